@@ -1,0 +1,397 @@
+Imports System.Management
+Imports Microsoft.Office.Interop
+Imports Microsoft.Office.Interop.Excel
+Partial Class I_Iva_stamparegistri
+	Inherits System.Windows.Forms.Form
+
+	'__________________________________________________________________________________
+	'                                stampa registro Iva orizzontale modalita Mdb
+	'__________________________________________________________________________________
+	Private Sub StampaMdb()
+
+		If IsNt(Progressivo) Then
+			Progressivo = 0
+		End If
+		Riga = 2
+		Col = 1
+		MemoryFattura = 0
+		Progressivo = Progressivo
+		MemoryFattura = rrcd0!NumeroFattura
+		memorydatafattura = rrcd0!DataFattura
+
+		rrcd1.Open("stampaIva", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+
+		Riga = 0
+
+		Intesta_PaginaMdb()
+
+		accredito = False
+
+		Do While Not rrcd0.EOF
+
+			' Rows arrive grouped by invoice number. When the number changes, the previous invoice
+			' is printed before this row is handled, and the credit flag is reset for the new
+			' invoice.
+			If Not MemoryFattura = rrcd0!NumeroFattura Then
+				Stampa_fatturaMdb()
+				accredito = False
+			End If
+			' Rows without a contact write no register lines, but Carica_Fattura still runs for
+			' them below.
+			If Not IsNt(rrcd0!idContatto) Then
+				' One tipoiva containing "R" marks the whole invoice, so its number gets the " R"
+				' suffix until the number changes.
+				If rrcd0!tipoiva Like ("*R*") Then
+					accredito = True
+				End If
+
+				MemoryFattura = rrcd0!NumeroFattura
+				Progressivo += 1
+				Riga += 1
+				' A new header starts once Riga passes 60 minus MaxArray rounded to the nearest
+				' whole number. For example, MaxArray 4.6 gives Int(5.1) = 5, so the limit is row
+				' 55.
+				If Riga > 60 - Int(MaxArray + 0.5) Then
+					Intesta_PaginaMdb()
+				End If
+
+				With rrcd1
+					.AddNew()
+					.Fields("Pagina").Value = Pagina
+					.Fields("Progressivo").Value = Progressivo
+					.Fields("Riga").Value = Riga
+					.Fields("DataReg").Value = FormatDateTime(rrcd0!dataTransazione, DateFormat.ShortDate)
+					' Mid caps the name at 255 characters, the Access text field maximum.
+					.Fields("nome").Value = Mid(nome, 1, 255)
+					.Fields("PIva").Value = Strings.Left(PIva, 250)
+					.Fields("NumeroFattura").Value = rrcd0!NumeroFattura
+					If accredito Then
+						.Fields("NumeroFattura").Value = rrcd0!NumeroFattura & " R"
+					End If
+					NumeroFattura = rrcd0!NumeroFattura
+					.Fields("descrizione").Value = rrcd0!nomesocietà
+					.Update()
+				End With
+
+				' Each invoice writes two rows, so the page limit is checked again before the
+				' second one.
+				If Riga > 60 - Int(MaxArray + 0.5) Then
+					Intesta_PaginaMdb()
+				End If
+
+				Riga += 1
+				With rrcd1
+					.AddNew()
+					.Fields("Pagina").Value = Pagina
+					.Fields("Progressivo").Value = Progressivo
+					.Fields("Riga").Value = Riga
+					.Fields("nome").Value = Mid(nome, 1, 255)
+					.Fields("PIva").Value = Strings.Left(PIva, 250)
+					.Fields("DataReg").Value = FormatDateTime(rrcd0.Fields("dataTransazione").Value, DateFormat.ShortDate)
+					dataTransazione = FormatDateTime(rrcd0!dataTransazione, DateFormat.ShortDate)
+					.Fields("NumeroFattura").Value = rrcd0!NumeroFattura
+					If accredito Then
+						.Fields("NumeroFattura").Value = rrcd0!NumeroFattura & " R"
+					End If
+					NumeroFattura = rrcd0!NumeroFattura
+					.Fields("descrizione").Value = "N.Fatt."
+					.Fields("descrizione").Value = .Fields("descrizione").Value & rrcd0!NumerofatturaAcquisto
+					.Fields("descrizione").Value = .Fields("descrizione").Value & " del " & rrcd0!DataFattura
+
+					If C_TipoIva = "C" Then
+						.Fields("descrizione").Value = "Corrisp."
+						.Fields("descrizione").Value = .Fields("descrizione").Value & "  " & rrcd0!DataFattura
+						.Fields("DataReg").Value = FormatDateTime(rrcd0!dataTransazione, DateFormat.ShortDate)
+
+					End If
+
+					.Update()
+
+					' The sign depends on the register. For "V", deposits minus withdrawals.
+					' Otherwise it is the reverse.
+					If C_TipoIva = "V" Then
+						.Fields("QuotaDeduzione").Value = FormatNumber(rrcd0!eurodepositi - rrcd0!europrelievi, 2)
+						PImpArray(1) = PImpArray(1) + rrcd0!eurodepositi - rrcd0!europrelievi
+						TImpArray(1) = TImpArray(1) + rrcd0!eurodepositi - rrcd0!europrelievi
+
+					Else
+						.Fields("QuotaDeduzione").Value = FormatNumber(rrcd0!europrelievi - rrcd0!eurodepositi, 2)
+						PImpArray(1) = PImpArray(1) + rrcd0!europrelievi - rrcd0!eurodepositi
+						TImpArray(1) = TImpArray(1) + rrcd0!europrelievi - rrcd0!eurodepositi
+
+					End If
+				End With
+
+			End If
+			Carica_Fattura()
+
+			rrcd0.MoveNext()
+
+		Loop
+
+		rrcd1.Close()
+
+		rrcd1.Open("stampaIva", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+
+		' The loop only prints an invoice when the next number differs, so the last invoice is
+		' printed here.
+		Stampa_fatturaMdb()
+
+		rrcd1.Close()
+
+		rrcd1.Open("stampaIva", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+
+		Stampa_totaliMdb()
+
+		rrcd1.Close()
+
+		Stringa = "A1:I" & Riga & Chr(34)
+
+		With CommonDialog1
+			AccessReport(Percorso_db, "StampaRegistroIva", 2)
+
+			On Error Resume Next
+
+		End With
+		Cursor.Current = Cursors.Default
+
+		Close_rrcd()
+		Exit Sub
+Errore_MDB_StampaFatture:
+		MsgBox(Err.Number & " " & Err.Description)
+
+		Close_rrcd()
+
+	End Sub
+
+	Private Sub StampaMdbNew()
+
+		Dim PercProgress As Double = 0
+		Dim SvaluePercProgress As Double = 0
+
+		If IsNt(Progressivo) Then
+			Progressivo = 0
+		End If
+		Riga = 2
+		Col = 1
+		MemoryFattura = 0
+
+		Progressivo = Progressivo
+		MemoryFattura = rrcd0!NumeroFattura
+		memorydatafattura = rrcd0!DataFattura
+
+		Apri_SCTemp()
+
+		rrcd1.Open("stampaIvaOr", cn_temp, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+
+		Riga = 0
+
+		Intesta_PaginaMdb()
+
+		accredito = False
+
+		' MoveLast fetches the whole keyset so RecordCount is reliable. The EOF guard avoids
+		' dividing by zero on an empty set. For example, Maximum 100 and 400 records give a step
+		' of 0.25.
+		If Not rrcd0.EOF Then
+			rrcd0.MoveLast()
+			PercProgress = 0
+			SvaluePercProgress = 0
+			SvaluePercProgress = ProgressBar1.Maximum / rrcd0.RecordCount
+
+			rrcd0.MoveFirst()
+			ProgressBar1.Visible = True
+		End If
+
+		Do While Not rrcd0.EOF
+
+			If Not MemoryFattura = rrcd0!NumeroFattura Then
+				Stampa_fatturaMdb()
+				accredito = False
+			End If
+			If Not IsNt(rrcd0!idContatto) Then
+				If rrcd0!tipoiva Like ("*R*") Then
+					accredito = True
+				End If
+
+				MemoryFattura = rrcd0!NumeroFattura
+				Progressivo += 1
+				Riga += 1
+
+				With rrcd1
+					Riga += 1
+					If Progressivo = 14 Then
+					End If
+					.AddNew()
+					.Fields("Pagina").Value = Pagina
+					.Fields("Progressivo").Value = Progressivo
+					.Fields("Riga").Value = Riga
+					.Fields("DataReg").Value = FormatDateTime(rrcd0.Fields("dataTransazione").Value, DateFormat.ShortDate)
+					.Fields("nome").Value = Mid(nome, 1, 255)
+					.Fields("PIva").Value = Strings.Left(PIva, 250)
+					.Fields("NumeroFattura").Value = rrcd0.Fields("NumeroFattura").Value
+					If accredito Then
+						.Fields("NumeroFattura").Value = rrcd0!NumeroFattura & " R"
+					End If
+					NumeroFattura = rrcd0.Fields("NumeroFattura").Value
+					.Fields("descrizione").Value = rrcd0.Fields("nomesocietà").Value
+					.Fields("IdValuta").Value = rrcd0.Fields("IdValuta").Value
+
+					On Error Resume Next
+
+					.Fields("descrizione").Value = .Fields("descrizione").Value & "N.Fatt."
+					.Fields("descrizione").Value = .Fields("descrizione").Value & " " & rrcd0!NumerofatturaAcquisto
+					.Fields("descrizione").Value = .Fields("descrizione").Value & " del " & rrcd0!DataFattura
+
+					.Fields("DataReg").Value = FormatDateTime(rrcd0!dataTransazione, DateFormat.ShortDate)
+					dataTransazione = FormatDateTime(rrcd0!dataTransazione, DateFormat.ShortDate)
+					.Fields("NumeroFattura").Value = rrcd0!NumeroFattura
+					If accredito Then
+						.Fields("NumeroFattura").Value = rrcd0!NumeroFattura & " R"
+					End If
+
+					' Here the test is on "A". For "A", withdrawals minus deposits; for any other
+					' register, deposits minus withdrawals.
+					If C_TipoIva = "A" Then
+						.Fields("Tfattura").Value = rrcd0!europrelievi - rrcd0!eurodepositi
+					Else
+						.Fields("Tfattura").Value = rrcd0!eurodepositi - rrcd0!europrelievi
+
+					End If
+
+					NumeroFattura = rrcd0.Fields("NumeroFattura").Value
+
+
+					.Update()
+
+					' These calls receive the same section, VAT type, transaction, Progressivo and
+					' Pagina as the row just saved, in this fixed order.
+					Sub_Imponibile(rrcd0!SezIva, rrcd0!tipoiva, rrcd0!numerotransazione, Progressivo, Pagina)
+
+					Sub_NonImponibile(rrcd0!SezIva, rrcd0!tipoiva, rrcd0!numerotransazione, Progressivo, Pagina)
+
+					Sub_Esente(rrcd0!SezIva, rrcd0!tipoiva, rrcd0!numerotransazione, Progressivo, Pagina)
+
+					Sub_Escluso(rrcd0!SezIva, rrcd0!tipoiva, rrcd0!numerotransazione, Progressivo, Pagina)
+
+					Sub_NonDed(rrcd0!SezIva, rrcd0!tipoiva, rrcd0!numerotransazione, Progressivo, Pagina)
+
+					Sub_ParzDed(rrcd0!SezIva, rrcd0!tipoiva, rrcd0!numerotransazione, Progressivo, Pagina)
+
+					Sub_IvaParzDed(rrcd0!SezIva, rrcd0!tipoiva, rrcd0!numerotransazione, Progressivo, Pagina)
+
+					Sub_IvaNonDed(rrcd0!SezIva, rrcd0!tipoiva, rrcd0!numerotransazione, Progressivo, Pagina)
+
+					Sub_IvaDed(rrcd0!SezIva, rrcd0!tipoiva, rrcd0!numerotransazione, Progressivo, Pagina)
+
+				End With
+
+			End If
+			' ProgressBar.Value rejects values above Maximum, so the bar wraps to zero instead of
+			' overflowing.
+			If PercProgress + SvaluePercProgress > ProgressBar1.Maximum Then
+				PercProgress = 0
+			End If
+			PercProgress = PercProgress + SvaluePercProgress
+			ProgressBar1.Value = PercProgress
+			rrcd0.MoveNext()
+
+		Loop
+
+
+		' rrcd0 is closed so it can be reused to reopen the temporary table for page numbering.
+		rrcd0.Close()
+
+		rrcd1.Close()
+
+
+		Apri_SCTemp()
+
+		rrcd0.Open("stampaIvaOr", cn_temp, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+
+		Riga = 0
+		' In the second pass, pages hold 19 rows and start after PaginaPrima. For example, 40 rows
+		' fill pages P+1 and P+2 with 19 rows each and put rows 39 and 40 on page P+3.
+		Pagina = PaginaPrima + 1
+
+		If Not rrcd0.EOF Then
+			rrcd0.MoveLast()
+			PercProgress = 0
+			SvaluePercProgress = 0
+			SvaluePercProgress = ProgressBar1.Maximum / rrcd0.RecordCount
+
+			rrcd0.MoveFirst()
+			ProgressBar1.Visible = True
+		End If
+
+		Do While Not rrcd0.EOF
+			Riga += 1
+			If Riga > 19 Then
+				Riga = 1
+				Pagina += 1
+			End If
+			rrcd0.Fields("Pagina").Value = Pagina
+			rrcd0.Update()
+			If PercProgress + SvaluePercProgress > ProgressBar1.Maximum Then
+				PercProgress = 0
+			End If
+			PercProgress = PercProgress + SvaluePercProgress
+			ProgressBar1.Value = PercProgress
+
+			rrcd0.MoveNext()
+
+		Loop
+
+		Close_rrcd()
+
+		ProgressBar1.Visible = False
+
+		AccessReport(Percorso_db, "StampaRegistroIvaOR", 2)
+
+		Close_rrcd()
+		Exit Sub
+Errore_MDB_StampaFatture:
+		MsgBox(Err.Number & " " & Err.Description)
+
+		Close_rrcd()
+
+	End Sub
+
+
+	Private Sub CheckIntra_Click(sender As Object, e As EventArgs) Handles CheckIntra.Click
+
+		' Only the "V" register can be intra-EU, so any other register clears the box.
+		If Combo4.Text <> "V" Then
+			CheckIntra.CheckState = CheckState.Unchecked
+			Exit Sub
+		End If
+
+		' With no section selected, the box keeps whatever state the click gave it.
+		If IsNt(C_Sezionale_Iva) Then
+			Exit Sub
+		End If
+
+		With rrcd1
+			sql = "Select * from IvaSezionale where id=" & C_Sezionale_Iva
+			.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+			If Not .EOF Then
+				' A nonzero Intra flag checks the box and zero clears it. If no section record is
+				' found, the box is left as clicked.
+				If Not .Fields("Intra").Value = 0 Then
+
+					If Combo4.Text = "V" Then
+						CheckIntra.CheckState = CheckState.Checked
+
+					End If
+				Else
+					CheckIntra.CheckState = CheckState.Unchecked
+				End If
+			End If
+			.Close()
+		End With
+
+		Mese.Focus()
+
+	End Sub
+
+End Class

@@ -1,0 +1,53 @@
+Partial Class Avvio_budget
+    Inherits System.Windows.Forms.Form
+
+    Public WithEvents _SSTab1_TabPage0 As System.Windows.Forms.TabPage
+    Public WithEvents ComBudget19 As System.Windows.Forms.Button
+    Public WithEvents ComBudget23 As System.Windows.Forms.Button
+    Public WithEvents ComBudget8 As System.Windows.Forms.Button
+    Public WithEvents ComBudget36 As System.Windows.Forms.Button
+    Public WithEvents ComBudget26 As System.Windows.Forms.Button
+    Public WithEvents ComBudget9 As System.Windows.Forms.Button
+    Public WithEvents _SSTab1_TabPage2 As System.Windows.Forms.TabPage
+    Public WithEvents Frame2 As System.Windows.Forms.GroupBox
+    Public WithEvents ComBudget7 As System.Windows.Forms.Button
+    Public WithEvents ComBudget6 As System.Windows.Forms.Button
+    Public WithEvents ComBudget5 As System.Windows.Forms.Button
+    Public WithEvents ComBudget4 As System.Windows.Forms.Button
+    Public WithEvents ComBudget3 As System.Windows.Forms.Button
+    Public WithEvents Testo46 As System.Windows.Forms.TextBox
+    Public WithEvents _SSTab1_TabPage1 As System.Windows.Forms.TabPage
+    Public WithEvents ComBudget15 As System.Windows.Forms.Button
+    Public WithEvents ComBudget10 As System.Windows.Forms.Button
+    Public WithEvents ComBudget18 As System.Windows.Forms.Button
+    Public WithEvents ComBudget21 As System.Windows.Forms.Button
+    Public WithEvents Frame1 As System.Windows.Forms.GroupBox
+    Public WithEvents Button19 As System.Windows.Forms.Button
+    Public WithEvents Button25 As System.Windows.Forms.Button
+    Public WithEvents ComBudget11 As System.Windows.Forms.Button
+    Public WithEvents ComBudget13 As System.Windows.Forms.Button
+    Public WithEvents ComBudget14 As System.Windows.Forms.Button
+    Public WithEvents ComBudget1 As System.Windows.Forms.Button
+    Public WithEvents Testo50 As System.Windows.Forms.TextBox
+    Public WithEvents ComBudget24 As System.Windows.Forms.Button
+    Public WithEvents ComBudget25 As System.Windows.Forms.Button
+    Public WithEvents ComBudget22 As System.Windows.Forms.Button
+    Public WithEvents DcProg1 As System.Windows.Forms.ComboBox
+    Public WithEvents SSTab1 As System.Windows.Forms.TabControl
+    Public WithEvents Command2 As System.Windows.Forms.Button
+    Public WithEvents Command41 As System.Windows.Forms.Button
+    Public WithEvents Command5 As System.Windows.Forms.Button
+    Public WithEvents Button30 As System.Windows.Forms.Button
+    Public WithEvents Frame5 As System.Windows.Forms.GroupBox
+    Public WithEvents Command3 As System.Windows.Forms.Button
+    Public WithEvents Command7 As System.Windows.Forms.Button
+    Public WithEvents Label4 As System.Windows.Forms.Label
+    Public WithEvents Button12 As System.Windows.Forms.Button
+    Public WithEvents Button13 As System.Windows.Forms.Button
+    Public WithEvents Command8 As System.Windows.Forms.Button
+    Public WithEvents Button14 As System.Windows.Forms.Button
+    Public WithEvents Button15 As System.Windows.Forms.Button
+    Public WithEvents DataGridView1 As System.Windows.Forms.DataGridView
+    Public WithEvents Button16 As System.Windows.Forms.Button
+    Public WithEvents Button17 As System.Windows.Forms.Button
+End Class

@@ -1,0 +1,49 @@
+Partial Class Avvio_Cambi
+    Inherits System.Windows.Forms.Form
+
+    Public WithEvents Command30 As System.Windows.Forms.Button
+    Public WithEvents Command29 As System.Windows.Forms.Button
+    Public WithEvents Command18 As System.Windows.Forms.Button
+    Public WithEvents _SSTab3_TabPage1 As System.Windows.Forms.TabPage
+    Public WithEvents Command25 As System.Windows.Forms.Button
+    Public WithEvents Command32 As System.Windows.Forms.Button
+    Public WithEvents Command33 As System.Windows.Forms.Button
+    Public WithEvents Command34 As System.Windows.Forms.Button
+    Public WithEvents _SSTab3_TabPage2 As System.Windows.Forms.TabPage
+    Public WithEvents Command7 As System.Windows.Forms.Button
+    Public WithEvents Command19 As System.Windows.Forms.Button
+    Public WithEvents _SSTab3_TabPage3 As System.Windows.Forms.TabPage
+    Public WithEvents SSTab3 As System.Windows.Forms.TabControl
+    Public WithEvents _SSTab1_TabPage0 As System.Windows.Forms.TabPage
+    Public WithEvents Command8 As System.Windows.Forms.Button
+    Public WithEvents Command17 As System.Windows.Forms.Button
+    Public WithEvents Command16 As System.Windows.Forms.Button
+    Public WithEvents Command15 As System.Windows.Forms.Button
+    Public WithEvents Command13 As System.Windows.Forms.Button
+    Public WithEvents Command9 As System.Windows.Forms.Button
+    Public WithEvents Command3 As System.Windows.Forms.Button
+    Public WithEvents Command6 As System.Windows.Forms.Button
+    Public WithEvents Command4 As System.Windows.Forms.Button
+    Public WithEvents _SSTab1_TabPage1 As System.Windows.Forms.TabPage
+    Public WithEvents ACommand1 As System.Windows.Forms.Button
+    Public WithEvents ACommand2 As System.Windows.Forms.Button
+    Public WithEvents ACommand8 As System.Windows.Forms.Button
+    Public WithEvents ACommand7 As System.Windows.Forms.Button
+    Public WithEvents ACommand15 As System.Windows.Forms.Button
+    Public WithEvents Command1 As System.Windows.Forms.Button
+    Public WithEvents _SSTab2_TabPage0 As System.Windows.Forms.TabPage
+    Public WithEvents ACommand16 As System.Windows.Forms.Button
+    Public WithEvents ACommand9 As System.Windows.Forms.Button
+    Public WithEvents _SSTab2_TabPage1 As System.Windows.Forms.TabPage
+    Public WithEvents Command11 As System.Windows.Forms.Button
+    Public WithEvents ACommand13 As System.Windows.Forms.Button
+    Public WithEvents ACommand14 As System.Windows.Forms.Button
+    Public WithEvents _SSTab2_TabPage2 As System.Windows.Forms.TabPage
+    Public WithEvents SSTab2 As System.Windows.Forms.TabControl
+    Public WithEvents _SSTab1_TabPage2 As System.Windows.Forms.TabPage
+    Public WithEvents SSTab1 As System.Windows.Forms.TabControl
+    Public WithEvents Command10 As System.Windows.Forms.Button
+    Public WithEvents ProgressBar1 As System.Windows.Forms.ProgressBar
+    Public WithEvents Label1 As System.Windows.Forms.Label
+    Public WithEvents Label21 As System.Windows.Forms.Label
+End Class

@@ -1,0 +1,407 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class CambInfoEuroInterroga
+    Inherits System.Windows.Forms.Form
+#Region "Windows Form Designer generated code "
+    <System.Diagnostics.DebuggerNonUserCode()> Public Sub New()
+        MyBase.New()
+        'This call is required by the Windows Form Designer.
+        InitializeComponent()
+    End Sub
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> Protected Overloads Overrides Sub Dispose(ByVal Disposing As Boolean)
+        If Disposing Then
+            If Not components Is Nothing Then
+                components.Dispose()
+            End If
+        End If
+        MyBase.Dispose(Disposing)
+    End Sub
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+    Public ToolTip1 As System.Windows.Forms.ToolTip
+    Public WithEvents Inizio As System.Windows.Forms.TextBox
+    Public WithEvents Fine As System.Windows.Forms.TextBox
+    Public WithEvents Tasso As System.Windows.Forms.TextBox
+    Public WithEvents Command35 As System.Windows.Forms.Button
+    Public WithEvents Importo As System.Windows.Forms.TextBox
+    Public WithEvents ImportoEuro As System.Windows.Forms.TextBox
+    Public WithEvents DCValute As System.Windows.Forms.ComboBox
+    Public WithEvents Label2 As System.Windows.Forms.Label
+    Public WithEvents Label3 As System.Windows.Forms.Label
+    Public WithEvents Label4 As System.Windows.Forms.Label
+    Public WithEvents Label5 As System.Windows.Forms.Label
+    Public WithEvents Label1 As System.Windows.Forms.Label
+    Public WithEvents Label6 As System.Windows.Forms.Label
+    Public WithEvents Frame1 As System.Windows.Forms.GroupBox
+    Public WithEvents DataGridCambi As System.Windows.Forms.DataGridView
+    Public WithEvents Frame2 As System.Windows.Forms.GroupBox
+    Public WithEvents Elenco As New System.Data.DataTable
+    Public WithEvents Label25 As System.Windows.Forms.Label
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(CambInfoEuroInterroga))
+        Dim DataGridViewCellStyle1 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle
+        Dim DataGridViewCellStyle2 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle
+        Dim DataGridViewCellStyle3 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle
+        Me.ToolTip1 = New System.Windows.Forms.ToolTip(Me.components)
+        Me.Frame1 = New System.Windows.Forms.GroupBox
+        Me.CheckErr = New System.Windows.Forms.CheckBox
+        Me.Inizio = New System.Windows.Forms.TextBox
+        Me.Fine = New System.Windows.Forms.TextBox
+        Me.Tasso = New System.Windows.Forms.TextBox
+        Me.Command35 = New System.Windows.Forms.Button
+        Me.Importo = New System.Windows.Forms.TextBox
+        Me.ImportoEuro = New System.Windows.Forms.TextBox
+        Me.DCValute = New System.Windows.Forms.ComboBox
+        Me.Label2 = New System.Windows.Forms.Label
+        Me.Label3 = New System.Windows.Forms.Label
+        Me.Label4 = New System.Windows.Forms.Label
+        Me.Label5 = New System.Windows.Forms.Label
+        Me.Label1 = New System.Windows.Forms.Label
+        Me.Label6 = New System.Windows.Forms.Label
+        Me.Frame2 = New System.Windows.Forms.GroupBox
+        Me.DataGridCambi = New System.Windows.Forms.DataGridView
+        Me.Label25 = New System.Windows.Forms.Label
+        Me.Frame1.SuspendLayout()
+        Me.Frame2.SuspendLayout()
+        CType(Me.DataGridCambi, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.SuspendLayout()
+        '
+        'Frame1
+        '
+        Me.Frame1.BackColor = System.Drawing.SystemColors.Control
+        Me.Frame1.Controls.Add(Me.CheckErr)
+        Me.Frame1.Controls.Add(Me.Inizio)
+        Me.Frame1.Controls.Add(Me.Fine)
+        Me.Frame1.Controls.Add(Me.Tasso)
+        Me.Frame1.Controls.Add(Me.Command35)
+        Me.Frame1.Controls.Add(Me.Importo)
+        Me.Frame1.Controls.Add(Me.ImportoEuro)
+        Me.Frame1.Controls.Add(Me.DCValute)
+        Me.Frame1.Controls.Add(Me.Label2)
+        Me.Frame1.Controls.Add(Me.Label3)
+        Me.Frame1.Controls.Add(Me.Label4)
+        Me.Frame1.Controls.Add(Me.Label5)
+        Me.Frame1.Controls.Add(Me.Label1)
+        Me.Frame1.Controls.Add(Me.Label6)
+        Me.Frame1.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.Frame1.Location = New System.Drawing.Point(2, 26)
+        Me.Frame1.Margin = New System.Windows.Forms.Padding(2)
+        Me.Frame1.Name = "Frame1"
+        Me.Frame1.Padding = New System.Windows.Forms.Padding(0)
+        Me.Frame1.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.Frame1.Size = New System.Drawing.Size(635, 98)
+        Me.Frame1.TabIndex = 6
+        Me.Frame1.TabStop = False
+        '
+        'CheckErr
+        '
+        Me.CheckErr.AutoSize = True
+        Me.CheckErr.CheckAlign = System.Drawing.ContentAlignment.MiddleRight
+        Me.CheckErr.ForeColor = System.Drawing.Color.Navy
+        Me.CheckErr.Location = New System.Drawing.Point(11, 67)
+        Me.CheckErr.Name = "CheckErr"
+        Me.CheckErr.Size = New System.Drawing.Size(83, 17)
+        Me.CheckErr.TabIndex = 18
+        Me.CheckErr.Text = "Check ERR"
+        Me.CheckErr.UseVisualStyleBackColor = True
+        '
+        'Inizio
+        '
+        Me.Inizio.AcceptsReturn = True
+        Me.Inizio.BackColor = System.Drawing.Color.White
+        Me.Inizio.Cursor = System.Windows.Forms.Cursors.IBeam
+        Me.Inizio.ForeColor = System.Drawing.SystemColors.WindowText
+        Me.Inizio.Location = New System.Drawing.Point(92, 27)
+        Me.Inizio.Margin = New System.Windows.Forms.Padding(2)
+        Me.Inizio.MaxLength = 0
+        Me.Inizio.Name = "Inizio"
+        Me.Inizio.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.Inizio.Size = New System.Drawing.Size(73, 20)
+        Me.Inizio.TabIndex = 1
+        '
+        'Fine
+        '
+        Me.Fine.AcceptsReturn = True
+        Me.Fine.BackColor = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(192, Byte), Integer))
+        Me.Fine.Cursor = System.Windows.Forms.Cursors.IBeam
+        Me.Fine.ForeColor = System.Drawing.SystemColors.WindowText
+        Me.Fine.Location = New System.Drawing.Point(168, 27)
+        Me.Fine.Margin = New System.Windows.Forms.Padding(2)
+        Me.Fine.MaxLength = 0
+        Me.Fine.Name = "Fine"
+        Me.Fine.ReadOnly = True
+        Me.Fine.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.Fine.Size = New System.Drawing.Size(73, 20)
+        Me.Fine.TabIndex = 10
+        Me.Fine.TabStop = False
+        '
+        'Tasso
+        '
+        Me.Tasso.AcceptsReturn = True
+        Me.Tasso.BackColor = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(192, Byte), Integer))
+        Me.Tasso.Cursor = System.Windows.Forms.Cursors.IBeam
+        Me.Tasso.ForeColor = System.Drawing.SystemColors.WindowText
+        Me.Tasso.Location = New System.Drawing.Point(256, 27)
+        Me.Tasso.Margin = New System.Windows.Forms.Padding(2)
+        Me.Tasso.MaxLength = 0
+        Me.Tasso.Name = "Tasso"
+        Me.Tasso.ReadOnly = True
+        Me.Tasso.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.Tasso.Size = New System.Drawing.Size(116, 20)
+        Me.Tasso.TabIndex = 9
+        Me.Tasso.TabStop = False
+        Me.Tasso.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+        '
+        'Command35
+        '
+        Me.Command35.BackColor = System.Drawing.SystemColors.Control
+        Me.Command35.Cursor = System.Windows.Forms.Cursors.Default
+        Me.Command35.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.Command35.Image = CType(resources.GetObject("Command35.Image"), System.Drawing.Image)
+        Me.Command35.Location = New System.Drawing.Point(536, 37)
+        Me.Command35.Margin = New System.Windows.Forms.Padding(2)
+        Me.Command35.Name = "Command35"
+        Me.Command35.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.Command35.Size = New System.Drawing.Size(92, 47)
+        Me.Command35.TabIndex = 8
+        Me.Command35.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+        Me.Command35.UseVisualStyleBackColor = False
+        '
+        'Importo
+        '
+        Me.Importo.AcceptsReturn = True
+        Me.Importo.BackColor = System.Drawing.Color.White
+        Me.Importo.Cursor = System.Windows.Forms.Cursors.IBeam
+        Me.Importo.ForeColor = System.Drawing.SystemColors.WindowText
+        Me.Importo.Location = New System.Drawing.Point(162, 65)
+        Me.Importo.Margin = New System.Windows.Forms.Padding(2)
+        Me.Importo.MaxLength = 0
+        Me.Importo.Name = "Importo"
+        Me.Importo.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.Importo.Size = New System.Drawing.Size(116, 20)
+        Me.Importo.TabIndex = 2
+        Me.Importo.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+        '
+        'ImportoEuro
+        '
+        Me.ImportoEuro.AcceptsReturn = True
+        Me.ImportoEuro.BackColor = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(192, Byte), Integer))
+        Me.ImportoEuro.Cursor = System.Windows.Forms.Cursors.IBeam
+        Me.ImportoEuro.ForeColor = System.Drawing.SystemColors.WindowText
+        Me.ImportoEuro.Location = New System.Drawing.Point(278, 65)
+        Me.ImportoEuro.Margin = New System.Windows.Forms.Padding(2)
+        Me.ImportoEuro.MaxLength = 0
+        Me.ImportoEuro.Name = "ImportoEuro"
+        Me.ImportoEuro.ReadOnly = True
+        Me.ImportoEuro.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.ImportoEuro.Size = New System.Drawing.Size(116, 20)
+        Me.ImportoEuro.TabIndex = 7
+        Me.ImportoEuro.TabStop = False
+        Me.ImportoEuro.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+        '
+        'DCValute
+        '
+        Me.DCValute.FormattingEnabled = True
+        Me.DCValute.Location = New System.Drawing.Point(11, 27)
+        Me.DCValute.Margin = New System.Windows.Forms.Padding(2)
+        Me.DCValute.Name = "DCValute"
+        Me.DCValute.Size = New System.Drawing.Size(77, 21)
+        Me.DCValute.TabIndex = 0
+        '
+        'Label2
+        '
+        Me.Label2.BackColor = System.Drawing.SystemColors.Control
+        Me.Label2.Cursor = System.Windows.Forms.Cursors.Default
+        Me.Label2.ForeColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(128, Byte), Integer))
+        Me.Label2.Location = New System.Drawing.Point(8, 13)
+        Me.Label2.Margin = New System.Windows.Forms.Padding(2, 0, 2, 0)
+        Me.Label2.Name = "Label2"
+        Me.Label2.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.Label2.Size = New System.Drawing.Size(73, 14)
+        Me.Label2.TabIndex = 16
+        Me.Label2.Text = "Currency"
+        '
+        'Label3
+        '
+        Me.Label3.BackColor = System.Drawing.SystemColors.Control
+        Me.Label3.Cursor = System.Windows.Forms.Cursors.Default
+        Me.Label3.ForeColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(128, Byte), Integer))
+        Me.Label3.Location = New System.Drawing.Point(108, 13)
+        Me.Label3.Margin = New System.Windows.Forms.Padding(2, 0, 2, 0)
+        Me.Label3.Name = "Label3"
+        Me.Label3.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.Label3.Size = New System.Drawing.Size(55, 14)
+        Me.Label3.TabIndex = 15
+        Me.Label3.Text = "From"
+        Me.Label3.TextAlign = System.Drawing.ContentAlignment.TopCenter
+        '
+        'Label4
+        '
+        Me.Label4.BackColor = System.Drawing.SystemColors.Control
+        Me.Label4.Cursor = System.Windows.Forms.Cursors.Default
+        Me.Label4.ForeColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(128, Byte), Integer))
+        Me.Label4.Location = New System.Drawing.Point(168, 13)
+        Me.Label4.Margin = New System.Windows.Forms.Padding(2, 0, 2, 0)
+        Me.Label4.Name = "Label4"
+        Me.Label4.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.Label4.Size = New System.Drawing.Size(55, 14)
+        Me.Label4.TabIndex = 14
+        Me.Label4.Text = "To"
+        Me.Label4.TextAlign = System.Drawing.ContentAlignment.TopCenter
+        '
+        'Label5
+        '
+        Me.Label5.BackColor = System.Drawing.SystemColors.Control
+        Me.Label5.Cursor = System.Windows.Forms.Cursors.Default
+        Me.Label5.ForeColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(128, Byte), Integer))
+        Me.Label5.Location = New System.Drawing.Point(256, 13)
+        Me.Label5.Margin = New System.Windows.Forms.Padding(2, 0, 2, 0)
+        Me.Label5.Name = "Label5"
+        Me.Label5.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.Label5.Size = New System.Drawing.Size(116, 14)
+        Me.Label5.TabIndex = 13
+        Me.Label5.Text = "Exchange Rate"
+        Me.Label5.TextAlign = System.Drawing.ContentAlignment.TopCenter
+        '
+        'Label1
+        '
+        Me.Label1.BackColor = System.Drawing.SystemColors.Control
+        Me.Label1.Cursor = System.Windows.Forms.Cursors.Default
+        Me.Label1.ForeColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(128, Byte), Integer))
+        Me.Label1.Location = New System.Drawing.Point(162, 48)
+        Me.Label1.Margin = New System.Windows.Forms.Padding(2, 0, 2, 0)
+        Me.Label1.Name = "Label1"
+        Me.Label1.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.Label1.Size = New System.Drawing.Size(116, 15)
+        Me.Label1.TabIndex = 12
+        Me.Label1.Text = "Amount"
+        Me.Label1.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+        '
+        'Label6
+        '
+        Me.Label6.BackColor = System.Drawing.SystemColors.Control
+        Me.Label6.Cursor = System.Windows.Forms.Cursors.Default
+        Me.Label6.ForeColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(128, Byte), Integer))
+        Me.Label6.Location = New System.Drawing.Point(278, 47)
+        Me.Label6.Margin = New System.Windows.Forms.Padding(2, 0, 2, 0)
+        Me.Label6.Name = "Label6"
+        Me.Label6.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.Label6.Size = New System.Drawing.Size(116, 15)
+        Me.Label6.TabIndex = 11
+        Me.Label6.Text = "Amount Conv."
+        Me.Label6.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+        '
+        'Frame2
+        '
+        Me.Frame2.BackColor = System.Drawing.SystemColors.Control
+        Me.Frame2.Controls.Add(Me.DataGridCambi)
+        Me.Frame2.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.Frame2.Location = New System.Drawing.Point(2, 128)
+        Me.Frame2.Margin = New System.Windows.Forms.Padding(2)
+        Me.Frame2.Name = "Frame2"
+        Me.Frame2.Padding = New System.Windows.Forms.Padding(0)
+        Me.Frame2.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.Frame2.Size = New System.Drawing.Size(637, 375)
+        Me.Frame2.TabIndex = 3
+        Me.Frame2.TabStop = False
+        '
+        'DataGridCambi
+        '
+        Me.DataGridCambi.AllowUserToAddRows = False
+        Me.DataGridCambi.AllowUserToDeleteRows = False
+        Me.DataGridCambi.AllowUserToOrderColumns = True
+        Me.DataGridCambi.BackgroundColor = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(192, Byte), Integer))
+        Me.DataGridCambi.ColumnHeadersBorderStyle = System.Windows.Forms.DataGridViewHeaderBorderStyle.[Single]
+        DataGridViewCellStyle1.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleLeft
+        DataGridViewCellStyle1.BackColor = System.Drawing.SystemColors.Control
+        DataGridViewCellStyle1.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        DataGridViewCellStyle1.ForeColor = System.Drawing.SystemColors.WindowText
+        DataGridViewCellStyle1.SelectionBackColor = System.Drawing.Color.White
+        DataGridViewCellStyle1.SelectionForeColor = System.Drawing.SystemColors.HighlightText
+        DataGridViewCellStyle1.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
+        Me.DataGridCambi.ColumnHeadersDefaultCellStyle = DataGridViewCellStyle1
+        Me.DataGridCambi.ColumnHeadersHeight = 36
+        DataGridViewCellStyle2.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleLeft
+        DataGridViewCellStyle2.BackColor = System.Drawing.SystemColors.Window
+        DataGridViewCellStyle2.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        DataGridViewCellStyle2.ForeColor = System.Drawing.SystemColors.ControlText
+        DataGridViewCellStyle2.SelectionBackColor = System.Drawing.Color.White
+        DataGridViewCellStyle2.SelectionForeColor = System.Drawing.SystemColors.HighlightText
+        DataGridViewCellStyle2.WrapMode = System.Windows.Forms.DataGridViewTriState.[False]
+        Me.DataGridCambi.DefaultCellStyle = DataGridViewCellStyle2
+        Me.DataGridCambi.EditMode = System.Windows.Forms.DataGridViewEditMode.EditProgrammatically
+        Me.DataGridCambi.Location = New System.Drawing.Point(6, 11)
+        Me.DataGridCambi.Margin = New System.Windows.Forms.Padding(2)
+        Me.DataGridCambi.Name = "DataGridCambi"
+        Me.DataGridCambi.ReadOnly = True
+        DataGridViewCellStyle3.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleLeft
+        DataGridViewCellStyle3.BackColor = System.Drawing.SystemColors.Control
+        DataGridViewCellStyle3.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        DataGridViewCellStyle3.ForeColor = System.Drawing.SystemColors.WindowText
+        DataGridViewCellStyle3.SelectionBackColor = System.Drawing.Color.White
+        DataGridViewCellStyle3.SelectionForeColor = System.Drawing.SystemColors.HighlightText
+        DataGridViewCellStyle3.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
+        Me.DataGridCambi.RowHeadersDefaultCellStyle = DataGridViewCellStyle3
+        Me.DataGridCambi.RowHeadersWidth = 20
+        Me.DataGridCambi.RowTemplate.DefaultCellStyle.BackColor = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(192, Byte), Integer))
+        Me.DataGridCambi.RowTemplate.DefaultCellStyle.ForeColor = System.Drawing.Color.Black
+        Me.DataGridCambi.RowTemplate.DefaultCellStyle.SelectionBackColor = System.Drawing.Color.LightGray
+        Me.DataGridCambi.RowTemplate.DefaultCellStyle.SelectionForeColor = System.Drawing.Color.Black
+        Me.DataGridCambi.RowTemplate.DefaultCellStyle.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
+        Me.DataGridCambi.RowTemplate.Height = 18
+        Me.DataGridCambi.RowTemplate.ReadOnly = True
+        Me.DataGridCambi.RowTemplate.Resizable = System.Windows.Forms.DataGridViewTriState.[True]
+        Me.DataGridCambi.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
+        Me.DataGridCambi.ShowCellErrors = False
+        Me.DataGridCambi.ShowEditingIcon = False
+        Me.DataGridCambi.ShowRowErrors = False
+        Me.DataGridCambi.Size = New System.Drawing.Size(629, 362)
+        Me.DataGridCambi.StandardTab = True
+        Me.DataGridCambi.TabIndex = 4
+        Me.DataGridCambi.TabStop = False
+        Me.DataGridCambi.VirtualMode = True
+        '
+        'Label25
+        '
+        Me.Label25.BackColor = System.Drawing.Color.FromArgb(CType(CType(128, Byte), Integer), CType(CType(128, Byte), Integer), CType(CType(255, Byte), Integer))
+        Me.Label25.Cursor = System.Windows.Forms.Cursors.Default
+        Me.Label25.Font = New System.Drawing.Font("Arial", 14.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label25.ForeColor = System.Drawing.Color.White
+        Me.Label25.Location = New System.Drawing.Point(-22, 0)
+        Me.Label25.Margin = New System.Windows.Forms.Padding(2, 0, 2, 0)
+        Me.Label25.Name = "Label25"
+        Me.Label25.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.Label25.Size = New System.Drawing.Size(685, 24)
+        Me.Label25.TabIndex = 5
+        Me.Label25.Text = "InforEuro"
+        Me.Label25.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        '
+        'CambInfoEuroInterroga
+        '
+        Me.BackColor = System.Drawing.SystemColors.Control
+        Me.ClientSize = New System.Drawing.Size(641, 505)
+        Me.Controls.Add(Me.Frame1)
+        Me.Controls.Add(Me.Frame2)
+        Me.Controls.Add(Me.Label25)
+        Me.Cursor = System.Windows.Forms.Cursors.Default
+        Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
+        Me.Location = New System.Drawing.Point(4, 23)
+        Me.Margin = New System.Windows.Forms.Padding(2)
+        Me.MaximizeBox = False
+        Me.Name = "CambInfoEuroInterroga"
+        Me.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+        Me.Frame1.ResumeLayout(False)
+        Me.Frame1.PerformLayout()
+        Me.Frame2.ResumeLayout(False)
+        CType(Me.DataGridCambi, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.ResumeLayout(False)
+
+    End Sub
+    Friend WithEvents CheckErr As System.Windows.Forms.CheckBox
+#End Region
+End Class

@@ -1,0 +1,206 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class Cambi_ApplicaMediaInforEuro
+#Region "Windows Form Designer generated code "
+	<System.Diagnostics.DebuggerNonUserCode()> Public Sub New()
+		MyBase.New()
+		'This call is required by the Windows Form Designer.
+		InitializeComponent()
+	End Sub
+	'Form overrides dispose to clean up the component list.
+	<System.Diagnostics.DebuggerNonUserCode()> Protected Overloads Overrides Sub Dispose(ByVal Disposing As Boolean)
+		If Disposing Then
+			If Not components Is Nothing Then
+				components.Dispose()
+			End If
+		End If
+		MyBase.Dispose(Disposing)
+	End Sub
+	'Required by the Windows Form Designer
+	Private components As System.ComponentModel.IContainer
+	Public ToolTip1 As System.Windows.Forms.ToolTip
+	Public WithEvents Command1 As System.Windows.Forms.Button
+	Public WithEvents Command35 As System.Windows.Forms.Button
+	Public WithEvents Option51 As System.Windows.Forms.RadioButton
+	Public WithEvents Option50 As System.Windows.Forms.RadioButton
+	Public WithEvents Check2 As System.Windows.Forms.CheckBox
+	Public WithEvents ProgressBar1 As System.Windows.Forms.ProgressBar
+	Public WithEvents DcProgettoL1 As System.Windows.Forms.ComboBox
+	Public WithEvents Label23 As System.Windows.Forms.Label
+	Public WithEvents Label1 As System.Windows.Forms.Label
+	Public WithEvents Label25 As System.Windows.Forms.Label
+	'NOTE: The following procedure is required by the Windows Form Designer
+	'It can be modified using the Windows Form Designer.
+	'Do not modify it using the code editor.
+	<System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(Cambi_ApplicaMediaInforEuro))
+        Me.ToolTip1 = New System.Windows.Forms.ToolTip(Me.components)
+        Me.Command1 = New System.Windows.Forms.Button()
+        Me.Command35 = New System.Windows.Forms.Button()
+        Me.Option51 = New System.Windows.Forms.RadioButton()
+        Me.Option50 = New System.Windows.Forms.RadioButton()
+        Me.Check2 = New System.Windows.Forms.CheckBox()
+        Me.ProgressBar1 = New System.Windows.Forms.ProgressBar()
+        Me.DcProgettoL1 = New System.Windows.Forms.ComboBox()
+        Me.Label23 = New System.Windows.Forms.Label()
+        Me.Label1 = New System.Windows.Forms.Label()
+        Me.Label25 = New System.Windows.Forms.Label()
+        Me.SuspendLayout()
+        '
+        'Command1
+        '
+        Me.Command1.BackColor = System.Drawing.SystemColors.Control
+        Me.Command1.Cursor = System.Windows.Forms.Cursors.Default
+        Me.Command1.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.Command1.Image = CType(resources.GetObject("Command1.Image"), System.Drawing.Image)
+        Me.Command1.Location = New System.Drawing.Point(6, 121)
+        Me.Command1.Name = "Command1"
+        Me.Command1.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.Command1.Size = New System.Drawing.Size(169, 57)
+        Me.Command1.TabIndex = 9
+        Me.Command1.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+        Me.Command1.UseVisualStyleBackColor = False
+        '
+        'Command35
+        '
+        Me.Command35.BackColor = System.Drawing.SystemColors.Control
+        Me.Command35.Cursor = System.Windows.Forms.Cursors.Default
+        Me.Command35.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.Command35.Image = CType(resources.GetObject("Command35.Image"), System.Drawing.Image)
+        Me.Command35.Location = New System.Drawing.Point(183, 122)
+        Me.Command35.Name = "Command35"
+        Me.Command35.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.Command35.Size = New System.Drawing.Size(169, 57)
+        Me.Command35.TabIndex = 8
+        Me.Command35.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+        Me.Command35.UseVisualStyleBackColor = False
+        '
+        'Option51
+        '
+        Me.Option51.BackColor = System.Drawing.SystemColors.Control
+        Me.Option51.CheckAlign = System.Drawing.ContentAlignment.MiddleRight
+        Me.Option51.Checked = True
+        Me.Option51.Cursor = System.Windows.Forms.Cursors.Default
+        Me.Option51.ForeColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(128, Byte), Integer))
+        Me.Option51.Location = New System.Drawing.Point(18, 87)
+        Me.Option51.Name = "Option51"
+        Me.Option51.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.Option51.Size = New System.Drawing.Size(150, 19)
+        Me.Option51.TabIndex = 6
+        Me.Option51.TabStop = True
+        Me.Option51.Text = "Use Report Date"
+        Me.Option51.UseVisualStyleBackColor = False
+        '
+        'Option50
+        '
+        Me.Option50.BackColor = System.Drawing.SystemColors.Control
+        Me.Option50.CheckAlign = System.Drawing.ContentAlignment.MiddleRight
+        Me.Option50.Cursor = System.Windows.Forms.Cursors.Default
+        Me.Option50.ForeColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(128, Byte), Integer))
+        Me.Option50.Location = New System.Drawing.Point(18, 68)
+        Me.Option50.Name = "Option50"
+        Me.Option50.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.Option50.Size = New System.Drawing.Size(150, 19)
+        Me.Option50.TabIndex = 5
+        Me.Option50.TabStop = True
+        Me.Option50.Text = "Use Summary Date"
+        Me.Option50.UseVisualStyleBackColor = False
+        '
+        'Check2
+        '
+        Me.Check2.BackColor = System.Drawing.SystemColors.Control
+        Me.Check2.Checked = True
+        Me.Check2.CheckState = System.Windows.Forms.CheckState.Checked
+        Me.Check2.Cursor = System.Windows.Forms.Cursors.Default
+        Me.Check2.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.Check2.Location = New System.Drawing.Point(324, 72)
+        Me.Check2.Name = "Check2"
+        Me.Check2.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.Check2.Size = New System.Drawing.Size(17, 17)
+        Me.Check2.TabIndex = 4
+        Me.Check2.UseVisualStyleBackColor = False
+        Me.Check2.Visible = False
+        '
+        'ProgressBar1
+        '
+        Me.ProgressBar1.Location = New System.Drawing.Point(5, 185)
+        Me.ProgressBar1.Maximum = 10000
+        Me.ProgressBar1.Name = "ProgressBar1"
+        Me.ProgressBar1.Size = New System.Drawing.Size(348, 11)
+        Me.ProgressBar1.TabIndex = 2
+        Me.ProgressBar1.Visible = False
+        '
+        'DcProgettoL1
+        '
+        Me.DcProgettoL1.FormattingEnabled = True
+        Me.DcProgettoL1.Location = New System.Drawing.Point(64, 37)
+        Me.DcProgettoL1.Name = "DcProgettoL1"
+        Me.DcProgettoL1.Size = New System.Drawing.Size(289, 21)
+        Me.DcProgettoL1.TabIndex = 0
+        '
+        'Label23
+        '
+        Me.Label23.BackColor = System.Drawing.SystemColors.Control
+        Me.Label23.Cursor = System.Windows.Forms.Cursors.Default
+        Me.Label23.ForeColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(128, Byte), Integer))
+        Me.Label23.Location = New System.Drawing.Point(174, 71)
+        Me.Label23.Name = "Label23"
+        Me.Label23.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.Label23.Size = New System.Drawing.Size(162, 18)
+        Me.Label23.TabIndex = 7
+        Me.Label23.Text = "Use Doc. Date"
+        Me.Label23.Visible = False
+        '
+        'Label1
+        '
+        Me.Label1.BackColor = System.Drawing.SystemColors.Control
+        Me.Label1.Cursor = System.Windows.Forms.Cursors.Default
+        Me.Label1.ForeColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(128, Byte), Integer))
+        Me.Label1.Location = New System.Drawing.Point(2, 41)
+        Me.Label1.Name = "Label1"
+        Me.Label1.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.Label1.Size = New System.Drawing.Size(97, 17)
+        Me.Label1.TabIndex = 3
+        Me.Label1.Text = "Project"
+        Me.Label1.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        '
+        'Label25
+        '
+        Me.Label25.BackColor = System.Drawing.Color.FromArgb(CType(CType(128, Byte), Integer), CType(CType(128, Byte), Integer), CType(CType(255, Byte), Integer))
+        Me.Label25.Cursor = System.Windows.Forms.Cursors.Default
+        Me.Label25.Font = New System.Drawing.Font("Arial", 12.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label25.ForeColor = System.Drawing.Color.White
+        Me.Label25.Location = New System.Drawing.Point(-65, 0)
+        Me.Label25.Name = "Label25"
+        Me.Label25.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.Label25.Size = New System.Drawing.Size(489, 28)
+        Me.Label25.TabIndex = 1
+        Me.Label25.Text = "Convert to Euro - Average InforEuro"
+        Me.Label25.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        '
+        'Cambi_ApplicaMediaInforEuro
+        '
+        Me.BackColor = System.Drawing.SystemColors.Control
+        Me.ClientSize = New System.Drawing.Size(359, 219)
+        Me.Controls.Add(Me.Command1)
+        Me.Controls.Add(Me.Command35)
+        Me.Controls.Add(Me.Option51)
+        Me.Controls.Add(Me.Option50)
+        Me.Controls.Add(Me.Check2)
+        Me.Controls.Add(Me.ProgressBar1)
+        Me.Controls.Add(Me.DcProgettoL1)
+        Me.Controls.Add(Me.Label23)
+        Me.Controls.Add(Me.Label1)
+        Me.Controls.Add(Me.Label25)
+        Me.Cursor = System.Windows.Forms.Cursors.Default
+        Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
+        Me.Location = New System.Drawing.Point(4, 23)
+        Me.MaximizeBox = False
+        Me.Name = "Cambi_ApplicaMediaInforEuro"
+        Me.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+        Me.ResumeLayout(False)
+
+    End Sub
+#End Region
+End Class

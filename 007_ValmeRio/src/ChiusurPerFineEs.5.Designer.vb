@@ -1,0 +1,56 @@
+Partial Class ChiusurPerFineEs
+    Inherits System.Windows.Forms.Form
+
+    Public WithEvents Button3 As System.Windows.Forms.Button
+    Public WithEvents Button4 As System.Windows.Forms.Button
+    Public WithEvents Button5 As System.Windows.Forms.Button
+    Public WithEvents DescrizioneCF As System.Windows.Forms.TextBox
+    Public WithEvents NrRegCheckF As System.Windows.Forms.TextBox
+    Public WithEvents Label51 As System.Windows.Forms.Label
+    Public WithEvents Label52 As System.Windows.Forms.Label
+    Friend WithEvents VDiffCambio1 As System.Windows.Forms.TabControl
+    Friend WithEvents DataGridCheckF As System.Windows.Forms.DataGridView
+    Friend WithEvents DataGrid1 As System.Windows.Forms.DataGridView
+    Friend WithEvents DataGridC_Trasf As System.Windows.Forms.DataGridView
+    Friend WithEvents DataGridRisc As System.Windows.Forms.DataGridView
+    Public WithEvents Button13 As System.Windows.Forms.Button
+    Friend WithEvents TabPage10 As System.Windows.Forms.TabPage
+    Public WithEvents Nr_RecordCtc As System.Windows.Forms.TextBox
+    Public WithEvents DescrizioneChiusuraCT As System.Windows.Forms.TextBox
+    Public WithEvents Label63 As System.Windows.Forms.Label
+    Public WithEvents Button10 As System.Windows.Forms.Button
+    Public WithEvents Button11 As System.Windows.Forms.Button
+    Public WithEvents Label64 As System.Windows.Forms.Label
+    Public WithEvents Button12 As System.Windows.Forms.Button
+    Friend WithEvents DataGridCApp As System.Windows.Forms.DataGridView
+    Public WithEvents BalanceCtc As System.Windows.Forms.TextBox
+    Public WithEvents TDareCtc As System.Windows.Forms.TextBox
+    Public WithEvents TAvereCtc As System.Windows.Forms.TextBox
+    Public WithEvents Label65 As System.Windows.Forms.Label
+    Public WithEvents Label67 As System.Windows.Forms.Label
+    Public WithEvents Label68 As System.Windows.Forms.Label
+    Public WithEvents ProgressBar2 As System.Windows.Forms.ProgressBar
+    Public WithEvents CheckBox1 As System.Windows.Forms.CheckBox
+    Public WithEvents Label73 As System.Windows.Forms.Label
+    Public WithEvents contoFdoRischiCambioP As System.Windows.Forms.TextBox
+    Public WithEvents contoFdoRischiCambioA As System.Windows.Forms.TextBox
+    Friend WithEvents TabPage12 As System.Windows.Forms.TabPage
+    Friend WithEvents DataGridDiffC As System.Windows.Forms.DataGridView
+    Public WithEvents Button20 As System.Windows.Forms.Button
+    Public WithEvents Button21 As System.Windows.Forms.Button
+    Public WithEvents Button22 As System.Windows.Forms.Button
+    Public WithEvents Button23 As System.Windows.Forms.Button
+    Public WithEvents Label75 As System.Windows.Forms.Label
+    Public WithEvents DifC1 As System.Windows.Forms.TextBox
+    Public WithEvents Text41 As System.Windows.Forms.TextBox
+    Public WithEvents SCambioP1 As System.Windows.Forms.TextBox
+    Public WithEvents SCambioA1 As System.Windows.Forms.TextBox
+    Public WithEvents VFdoRischiCambioP1 As System.Windows.Forms.TextBox
+    Public WithEvents Label76 As System.Windows.Forms.Label
+    Public WithEvents Label77 As System.Windows.Forms.Label
+    Public WithEvents Label78 As System.Windows.Forms.Label
+    Public WithEvents Label79 As System.Windows.Forms.Label
+    Public WithEvents DescrizioneGCaFdo As System.Windows.Forms.TextBox
+    Public WithEvents Label74 As System.Windows.Forms.Label
+    Friend WithEvents CheckBox4 As System.Windows.Forms.CheckBox
+End Class

@@ -1,0 +1,53 @@
+Partial Class ChiusurPerFineEs
+    Inherits System.Windows.Forms.Form
+
+    Public WithEvents Button39 As System.Windows.Forms.Button
+    Public WithEvents TEcaOngSel As System.Windows.Forms.TextBox
+    Public WithEvents EcaOngEuro As System.Windows.Forms.TextBox
+    Public WithEvents Label89 As System.Windows.Forms.Label
+    Public WithEvents Label90 As System.Windows.Forms.Label
+    Public WithEvents Button40 As System.Windows.Forms.Button
+    Friend WithEvents DataGrGaOng1 As System.Windows.Forms.DataGridView
+    Public WithEvents Button41 As System.Windows.Forms.Button
+    Public WithEvents Button42 As System.Windows.Forms.Button
+    Public WithEvents Button43 As System.Windows.Forms.Button
+    Public WithEvents DescrEcaOng As System.Windows.Forms.TextBox
+    Public WithEvents Label91 As System.Windows.Forms.Label
+    Public WithEvents DebitCaOng As System.Windows.Forms.TextBox
+    Public WithEvents T_ContoOneriOng As System.Windows.Forms.TextBox
+    Public WithEvents CheckOaO As System.Windows.Forms.CheckBox
+    Public WithEvents Label92 As System.Windows.Forms.Label
+    Public WithEvents Button44 As System.Windows.Forms.Button
+    Public WithEvents Label93 As System.Windows.Forms.Label
+    Public WithEvents DataChiusuraBilancio As System.Windows.Forms.TextBox
+    Public WithEvents DGAsaldoProgettiSel As System.Windows.Forms.TextBox
+    Public WithEvents Label94 As System.Windows.Forms.Label
+    Friend WithEvents TabPage11 As System.Windows.Forms.TabPage
+    Friend WithEvents DataGrDataSede As System.Windows.Forms.DataGridView
+    Public WithEvents TextBox4 As System.Windows.Forms.TextBox
+    Public WithEvents TextBox5 As System.Windows.Forms.TextBox
+    Public WithEvents TextBox6 As System.Windows.Forms.TextBox
+    Public WithEvents Button14 As System.Windows.Forms.Button
+    Public WithEvents CheckIntroiti As System.Windows.Forms.CheckBox
+    Public WithEvents DataComboCee As System.Windows.Forms.ComboBox
+    Public WithEvents Label66 As System.Windows.Forms.Label
+    Friend WithEvents DataGridCPr_Cr As System.Windows.Forms.DataGridView
+    Public WithEvents Label69 As System.Windows.Forms.Label
+    Friend WithEvents TabPage16 As System.Windows.Forms.TabPage
+    Public WithEvents Button15 As System.Windows.Forms.Button
+    Public WithEvents Button16 As System.Windows.Forms.Button
+    Public WithEvents Button17 As System.Windows.Forms.Button
+    Public WithEvents Button18 As System.Windows.Forms.Button
+    Public WithEvents TotaleEvdarex As System.Windows.Forms.TextBox
+    Public WithEvents Nr_RegEvdarex As System.Windows.Forms.TextBox
+    Public WithEvents Label70 As System.Windows.Forms.Label
+    Public WithEvents Label71 As System.Windows.Forms.Label
+    Public WithEvents Label72 As System.Windows.Forms.Label
+    Friend WithEvents DataGridChiusuraEvdarex As System.Windows.Forms.DataGridView
+    Public WithEvents CheckM As System.Windows.Forms.CheckBox
+    Public WithEvents Label95 As System.Windows.Forms.Label
+    Public WithEvents TEntering As System.Windows.Forms.TextBox
+    Public WithEvents Label96 As System.Windows.Forms.Label
+    Public WithEvents Button19 As System.Windows.Forms.Button
+    Private WithEvents ShowAllLabel As System.Windows.Forms.ToolStripStatusLabel
+End Class

@@ -1,0 +1,110 @@
+Partial Friend Class Dettaglio_conti
+    Inherits System.Windows.Forms.Form
+
+    ''' <summary>
+    ''' Every branch sets the same seventeen captions. A control left out of a branch keeps whatever
+    ''' text it had before, such as a caption from a previous call in another language. Any new
+    ''' caption must be added to all five branches.
+    ''' </summary>
+    Private Sub TraduciFormDettaglio_conti()
+        ' A failed assignment skips only that caption, and the rest of the branch still runs. The
+        ' skipped control keeps its earlier text.
+        On Error Resume Next
+        ' Any code not listed below, including an empty one, falls to Case Else and gets the
+        ' Italian captions. The Portuguese branch matches "PO".
+        Select Case ModuleTraduzioni.Id_LinguaClient
+            Case "EN"
+                Label1.Text = "1st Title"
+                Label12.Text = "Category"
+                Label13.Text = "Title"
+                Label14.Text = "Title"
+                Label2.Text = "Title"
+                Label25.Text = "Creation/Amend  Detail B/Lines for projects"
+                Label3.Text = "Level"
+                Label4.Text = "Category"
+                Label5.Text = "Title"
+                Label6.Text = "Description"
+                Label7.Text = "Chart of Accounts"
+                Label8.Text = "B.Lines"
+                Label9.Text = "Unit of measuram."
+                Label10.Text = "Quantity"
+                Label11.Text = "Price"
+                ' The two tab titles are set here with the labels, so one call localizes both
+                ' tabs.
+                TabPage1.Text = "Budget Lines"
+                TabPage2.Text = "Titles"
+            Case "ES"
+                Label1.Text = "Título"
+                Label13.Text = "Título"
+                Label14.Text = "Título"
+                Label2.Text = "Título"
+                Label25.Text = "Creación/Amend Detalle B/Artículos para proyectos"
+                Label3.Text = "Nivel"
+                Label4.Text = "Categoría"
+                Label5.Text = "Título"
+                Label6.Text = "Descripción"
+                Label7.Text = "Catálogo de cuentas"
+                Label8.Text = "Cuentas"
+                Label9.Text = "Unidad de medida"
+                Label10.Text = "Cantidad"
+                Label11.Text = "Precio"
+                TabPage1.Text = "Rubros"
+                TabPage2.Text = "Títulos"
+                Label12.Text = "Categoría"
+            Case "PO"
+                Label1.Text = "Título"
+                Label13.Text = "Título"
+                Label14.Text = "Título"
+                Label2.Text = "Título"
+                Label25.Text = "Criação/detalhe Correção B/Itens para projetos"
+                Label3.Text = "Nível"
+                Label4.Text = "Categoria"
+                Label5.Text = "Título"
+                Label6.Text = "Descrição"
+                Label7.Text = "Plano de Contas"
+                Label8.Text = "Contas"
+                Label9.Text = "Unidade de medida"
+                Label10.Text = "Quantidade"
+                Label11.Text = "Preço"
+                Label12.Text = "Categoria"
+                TabPage1.Text = "Rubricas orçamentais"
+                TabPage2.Text = "Títulos"
+            Case "FR"
+                Label1.Text = "Titre"
+                Label13.Text = "Titre"
+                Label14.Text = "Titre"
+                Label2.Text = "Titre"
+                Label25.Text = "Création/Correction de détail B/Articles de projets"
+                Label3.Text = "Niveau"
+                Label4.Text = "Catégorie"
+                Label5.Text = "Titre"
+                Label6.Text = "Description"
+                Label7.Text = "Plan comptable"
+                Label8.Text = "Comptes"
+                Label9.Text = "Unité de mesure"
+                Label10.Text = "Quantité"
+                Label11.Text = "Prix"
+                Label12.Text = "Catégorie"
+                TabPage1.Text = "Postes budgétaires"
+                TabPage2.Text = "Titres"
+            Case Else
+                Label1.Text = "Titolo"
+                Label13.Text = "Titolo"
+                Label14.Text = "Titolo"
+                Label2.Text = "Titolo"
+                Label25.Text = "Creazione/Correzione  dettaglio B/Items per progetti"
+                Label3.Text = "Livello"
+                Label4.Text = "Categoria"
+                Label5.Text = "Titolo"
+                Label6.Text = "Descrizione"
+                Label7.Text = "Piano dei Conti"
+                Label8.Text = "Totale conti"
+                Label9.Text = "Unità di Misura"
+                Label10.Text = "Quantità"
+                Label11.Text = "Prezzo"
+                Label12.Text = "Categoria"
+                TabPage1.Text = "Budget Lines"
+                TabPage2.Text = "Titoli"
+        End Select
+    End Sub
+End Class

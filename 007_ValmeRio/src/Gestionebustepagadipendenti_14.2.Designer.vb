@@ -1,0 +1,50 @@
+Partial Class Gestionebustepagadipendenti_14
+    Inherits System.Windows.Forms.Form
+
+    Public WithEvents Option11 As System.Windows.Forms.RadioButton
+    Public WithEvents Option12 As System.Windows.Forms.RadioButton
+    Public WithEvents TotaleImponibile As System.Windows.Forms.TextBox
+    Public WithEvents Command3 As System.Windows.Forms.Button
+    Public WithEvents DataGrid1 As System.Windows.Forms.DataGridView
+    Public WithEvents Ref_Nr As System.Windows.Forms.TextBox
+    Public WithEvents Eurodepositi As System.Windows.Forms.TextBox
+    Public WithEvents DCBItem As System.Windows.Forms.ComboBox
+    Public WithEvents Label2 As System.Windows.Forms.Label
+    Public WithEvents Label24 As System.Windows.Forms.Label
+    Public WithEvents Label29 As System.Windows.Forms.Label
+    Public WithEvents Label44 As System.Windows.Forms.Label
+    Public WithEvents Label13 As System.Windows.Forms.Label
+    Public WithEvents Label12 As System.Windows.Forms.Label
+    Public WithEvents Label11 As System.Windows.Forms.Label
+    Public WithEvents Label9 As System.Windows.Forms.Label
+    Public WithEvents Frame1 As GroupBox
+    Public WithEvents Databusta As System.Windows.Forms.TextBox
+    Public WithEvents Elenco As System.Data.DataTable
+    Public WithEvents DataCombo1 As System.Windows.Forms.ComboBox
+    Public WithEvents DcProgetto As System.Windows.Forms.ComboBox
+    Public WithEvents ComboSedeAmm As System.Windows.Forms.ComboBox
+    Public WithEvents ComboSede As System.Windows.Forms.ComboBox
+    Public WithEvents DCIrpef1 As System.Windows.Forms.ComboBox
+    Public WithEvents DCIrpef2 As System.Windows.Forms.ComboBox
+    Public WithEvents DCIrpef3 As System.Windows.Forms.ComboBox
+    Public WithEvents DCIrpef4 As System.Windows.Forms.ComboBox
+    Public WithEvents DCIrpef5 As System.Windows.Forms.ComboBox
+    Public WithEvents DCIrpef6 As System.Windows.Forms.ComboBox
+    Public WithEvents DCIrpef7 As System.Windows.Forms.ComboBox
+    Public WithEvents DCIrpef0 As System.Windows.Forms.ComboBox
+    Public WithEvents Label5 As System.Windows.Forms.Label
+    Public WithEvents Label38 As System.Windows.Forms.Label
+    Public WithEvents Label40 As System.Windows.Forms.Label
+    Public WithEvents Label25 As System.Windows.Forms.Label
+    Public WithEvents Label26 As System.Windows.Forms.Label
+    Public WithEvents Label27 As System.Windows.Forms.Label
+    Public WithEvents Label8 As System.Windows.Forms.Label
+    Public WithEvents Label31 As System.Windows.Forms.Label
+    Public WithEvents Label6 As System.Windows.Forms.Label
+    Public WithEvents Label1 As System.Windows.Forms.Label
+    Public WithEvents Label7 As System.Windows.Forms.Label
+    Public WithEvents Label37 As System.Windows.Forms.Label
+    Public WithEvents Label36 As System.Windows.Forms.Label
+    Public WithEvents Label4 As System.Windows.Forms.Label
+    Public WithEvents Label3 As System.Windows.Forms.Label
+End Class

@@ -1,0 +1,255 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class I_Nota_ModificaModifica
+	Inherits System.Windows.Forms.Form
+#Region "Windows Form Designer generated code "
+	<System.Diagnostics.DebuggerNonUserCode()> Public Sub New()
+		MyBase.New()
+		'This call is required by the Windows Form Designer.
+		InitializeComponent()
+	End Sub
+	'Form overrides dispose to clean up the component list.
+	<System.Diagnostics.DebuggerNonUserCode()> Protected Overloads Overrides Sub Dispose(ByVal Disposing As Boolean)
+		If Disposing Then
+			If Not components Is Nothing Then
+				components.Dispose()
+			End If
+		End If
+		MyBase.Dispose(Disposing)
+	End Sub
+	'Required by the Windows Form Designer
+	Private components As System.ComponentModel.IContainer
+	Public ToolTip1 As System.Windows.Forms.ToolTip
+	Public WithEvents Elenco As New System.Data.DataTable
+    Public WithEvents Anno As System.Windows.Forms.TextBox
+    Public WithEvents Numero_Ricerca As System.Windows.Forms.TextBox
+    Public WithEvents Command2 As System.Windows.Forms.Button
+	Public WithEvents Command4 As System.Windows.Forms.Button
+	Public WithEvents DataGrid1 As System.Windows.Forms.DataGridView
+    Public WithEvents Nrmov As System.Windows.Forms.TextBox
+    Public WithEvents Label1 As System.Windows.Forms.Label
+	Public WithEvents Label3 As System.Windows.Forms.Label
+	Public WithEvents Label22 As System.Windows.Forms.Label
+    Public WithEvents Frame1 As System.Windows.Forms.GroupBox
+	Public WithEvents Label21 As System.Windows.Forms.Label
+	'NOTE: The following procedure is required by the Windows Form Designer
+	'It can be modified using the Windows Form Designer.
+	'Do not modify it using the code editor.
+	<System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+		Me.components = New System.ComponentModel.Container
+		Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(I_Nota_ModificaModifica))
+		Me.ToolTip1 = New System.Windows.Forms.ToolTip(components)
+		Me.Frame1 = New System.Windows.Forms.GroupBox
+		Me.Anno = New System.Windows.Forms.TextBox
+		Me.Numero_Ricerca = New System.Windows.Forms.TextBox
+		Me.Command2 = New System.Windows.Forms.Button
+		Me.Command4 = New System.Windows.Forms.Button
+		Me.DataGrid1 = New System.Windows.Forms.DataGridView
+		Me.Nrmov = New System.Windows.Forms.TextBox
+		Me.Label1 = New System.Windows.Forms.Label
+		Me.Label3 = New System.Windows.Forms.Label
+		Me.Label22 = New System.Windows.Forms.Label
+		Me.Label21 = New System.Windows.Forms.Label
+		Me.Frame1.SuspendLayout()
+		CType(Me.DataGrid1, System.ComponentModel.ISupportInitialize).BeginInit()
+		Me.SuspendLayout()
+		'
+		'Frame1
+		'
+		Me.Frame1.BackColor = System.Drawing.SystemColors.Control
+		Me.Frame1.Controls.Add(Me.Anno)
+		Me.Frame1.Controls.Add(Me.Numero_Ricerca)
+		Me.Frame1.Controls.Add(Me.Command2)
+		Me.Frame1.Controls.Add(Me.Command4)
+		Me.Frame1.Controls.Add(Me.DataGrid1)
+		Me.Frame1.Controls.Add(Me.Nrmov)
+		Me.Frame1.Controls.Add(Me.Label1)
+		Me.Frame1.Controls.Add(Me.Label3)
+		Me.Frame1.Controls.Add(Me.Label22)
+		Me.Frame1.ForeColor = System.Drawing.SystemColors.ControlText
+		Me.Frame1.Location = New System.Drawing.Point(0, 32)
+		Me.Frame1.Name = "Frame1"
+		Me.Frame1.Padding = New System.Windows.Forms.Padding(0)
+		Me.Frame1.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Frame1.Size = New System.Drawing.Size(721, 473)
+		Me.Frame1.TabIndex = 1
+		Me.Frame1.TabStop = False
+		'
+		'Anno
+		'
+		Me.Anno.AcceptsReturn = True
+		Me.Anno.BackColor = System.Drawing.Color.White
+		Me.Anno.Cursor = System.Windows.Forms.Cursors.IBeam
+		Me.Anno.ForeColor = System.Drawing.SystemColors.WindowText
+		Me.Anno.Location = New System.Drawing.Point(96, 16)
+		Me.Anno.MaxLength = 0
+		Me.Anno.Name = "Anno"
+		Me.Anno.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Anno.Size = New System.Drawing.Size(57, 22)
+		Me.Anno.TabIndex = 0
+		Me.Anno.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
+		'
+		'Numero_Ricerca
+		'
+		Me.Numero_Ricerca.AcceptsReturn = True
+		Me.Numero_Ricerca.BackColor = System.Drawing.SystemColors.Window
+		Me.Numero_Ricerca.Cursor = System.Windows.Forms.Cursors.IBeam
+		Me.Numero_Ricerca.ForeColor = System.Drawing.SystemColors.WindowText
+		Me.Numero_Ricerca.Location = New System.Drawing.Point(256, 16)
+		Me.Numero_Ricerca.MaxLength = 0
+		Me.Numero_Ricerca.Name = "Numero_Ricerca"
+		Me.Numero_Ricerca.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Numero_Ricerca.Size = New System.Drawing.Size(68, 22)
+		Me.Numero_Ricerca.TabIndex = 9
+		Me.Numero_Ricerca.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+		'
+		'Command2
+		'
+		Me.Command2.BackColor = System.Drawing.SystemColors.Control
+		Me.Command2.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Command2.ForeColor = System.Drawing.SystemColors.ControlText
+		Me.Command2.Image = CType(resources.GetObject("Command2.Image"), System.Drawing.Image)
+		Me.Command2.Location = New System.Drawing.Point(576, 352)
+		Me.Command2.Name = "Command2"
+		Me.Command2.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Command2.Size = New System.Drawing.Size(137, 57)
+		Me.Command2.TabIndex = 7
+		Me.Command2.Text = "Edit"
+		Me.Command2.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+		Me.Command2.UseVisualStyleBackColor = False
+		'
+		'Command4
+		'
+		Me.Command4.BackColor = System.Drawing.SystemColors.Control
+		Me.Command4.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Command4.ForeColor = System.Drawing.SystemColors.ControlText
+		Me.Command4.Image = CType(resources.GetObject("Command4.Image"), System.Drawing.Image)
+		Me.Command4.Location = New System.Drawing.Point(576, 409)
+		Me.Command4.Name = "Command4"
+		Me.Command4.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Command4.Size = New System.Drawing.Size(137, 57)
+		Me.Command4.TabIndex = 2
+		Me.Command4.TabStop = False
+		Me.Command4.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+		Me.Command4.UseVisualStyleBackColor = False
+		'
+		'DataGrid1
+		'
+		Me.DataGrid1.AllowUserToAddRows = False
+		Me.DataGrid1.AllowUserToDeleteRows = False
+		Me.DataGrid1.AllowUserToOrderColumns = True
+		Me.DataGrid1.BackgroundColor = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(192, Byte), Integer))
+		Me.DataGrid1.ColumnHeadersBorderStyle = System.Windows.Forms.DataGridViewHeaderBorderStyle.Single
+		Me.DataGrid1.EditMode = System.Windows.Forms.DataGridViewEditMode.EditProgrammatically
+		Me.DataGrid1.Location = New System.Drawing.Point(8, 48)
+		Me.DataGrid1.Name = "DataGrid1"
+		Me.DataGrid1.ReadOnly = True
+		Me.DataGrid1.RowHeadersWidth = 20
+		Me.DataGrid1.RowTemplate.DefaultCellStyle.BackColor = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(192, Byte), Integer))
+		Me.DataGrid1.RowTemplate.DefaultCellStyle.ForeColor = System.Drawing.Color.Black
+		Me.DataGrid1.RowTemplate.DefaultCellStyle.SelectionBackColor = System.Drawing.Color.LightGray
+		Me.DataGrid1.RowTemplate.DefaultCellStyle.SelectionForeColor = System.Drawing.Color.Black
+		Me.DataGrid1.RowTemplate.DefaultCellStyle.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
+		Me.DataGrid1.RowTemplate.Height = 18
+		Me.DataGrid1.RowTemplate.ReadOnly = True
+		Me.DataGrid1.RowTemplate.Resizable = System.Windows.Forms.DataGridViewTriState.[True]
+		Me.DataGrid1.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
+		Me.DataGrid1.ShowCellErrors = False
+		Me.DataGrid1.ShowEditingIcon = False
+		Me.DataGrid1.ShowRowErrors = False
+		Me.DataGrid1.Size = New System.Drawing.Size(553, 417)
+		Me.DataGrid1.StandardTab = True
+		Me.DataGrid1.TabIndex = 8
+		Me.DataGrid1.TabStop = False
+		Me.DataGrid1.VirtualMode = True
+		'
+		'Nrmov
+		'
+		Me.Nrmov.AcceptsReturn = True
+		Me.Nrmov.BackColor = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(192, Byte), Integer))
+		Me.Nrmov.Cursor = System.Windows.Forms.Cursors.IBeam
+		Me.Nrmov.ForeColor = System.Drawing.SystemColors.WindowText
+		Me.Nrmov.Location = New System.Drawing.Point(477, 16)
+		Me.Nrmov.MaxLength = 0
+		Me.Nrmov.Name = "nrmov"
+		Me.Nrmov.ReadOnly = True
+		Me.Nrmov.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Nrmov.Size = New System.Drawing.Size(76, 22)
+		Me.Nrmov.TabIndex = 4
+		Me.Nrmov.TabStop = False
+		Me.Nrmov.Visible = False
+		'
+		'Label1
+		'
+		Me.Label1.BackColor = System.Drawing.SystemColors.Control
+		Me.Label1.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Label1.ForeColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(128, Byte), Integer))
+		Me.Label1.Location = New System.Drawing.Point(8, 17)
+		Me.Label1.Name = "Label1"
+		Me.Label1.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Label1.Size = New System.Drawing.Size(89, 17)
+		Me.Label1.TabIndex = 10
+		Me.Label1.Text = "Year Budget"
+		'
+		'Label3
+		'
+		Me.Label3.BackColor = System.Drawing.SystemColors.Control
+		Me.Label3.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Label3.ForeColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(128, Byte), Integer))
+		Me.Label3.Location = New System.Drawing.Point(412, 16)
+		Me.Label3.Name = "Label3"
+		Me.Label3.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Label3.Size = New System.Drawing.Size(83, 17)
+		Me.Label3.TabIndex = 5
+		Me.Label3.Text = "No. PN"
+		Me.Label3.Visible = False
+		'
+		'Label22
+		'
+		Me.Label22.BackColor = System.Drawing.SystemColors.Control
+		Me.Label22.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Label22.ForeColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(128, Byte), Integer))
+		Me.Label22.Location = New System.Drawing.Point(176, 17)
+		Me.Label22.Name = "Label22"
+		Me.Label22.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Label22.Size = New System.Drawing.Size(73, 17)
+		Me.Label22.TabIndex = 6
+		Me.Label22.Text = "Note Nr."
+		'
+		'Label21
+		'
+		Me.Label21.BackColor = System.Drawing.Color.FromArgb(CType(CType(128, Byte), Integer), CType(CType(128, Byte), Integer), CType(CType(255, Byte), Integer))
+		Me.Label21.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Label21.Font = New System.Drawing.Font("Arial", 14.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		Me.Label21.ForeColor = System.Drawing.Color.White
+		Me.Label21.Location = New System.Drawing.Point(-41, 0)
+		Me.Label21.Name = "Label21"
+		Me.Label21.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Label21.Size = New System.Drawing.Size(809, 28)
+		Me.Label21.TabIndex = 3
+		Me.Label21.Text = "Edit Debit Notes"
+		Me.Label21.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+		'
+		'I_Nota_ModificaModifica
+		'
+		Me.BackColor = System.Drawing.SystemColors.Control
+		Me.ClientSize = New System.Drawing.Size(727, 510)
+		Me.Controls.Add(Me.Frame1)
+		Me.Controls.Add(Me.Label21)
+		Me.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
+		Me.Location = New System.Drawing.Point(21, 40)
+		Me.MaximizeBox = False
+		Me.Name = "i_Nota_ModificaModifica"
+		Me.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+		Me.Frame1.ResumeLayout(False)
+		Me.Frame1.PerformLayout()
+		CType(Me.DataGrid1, System.ComponentModel.ISupportInitialize).EndInit()
+		Me.ResumeLayout(False)
+		Call InitializeDataGridView(Me.DataGrid1)
+
+	End Sub
+	Private WithEvents ShowAllLabel As New System.Windows.Forms.ToolStripStatusLabel("Show &All")
+#End Region
+
+End Class

@@ -1,0 +1,54 @@
+Partial Class I_PD
+    Inherits System.Windows.Forms.Form
+
+    Public WithEvents ICPAccountE As TextBox
+    Public WithEvents ICPRef_Nr As TextBox
+    Public WithEvents ICPAccount As TextBox
+    Public WithEvents ICPDValuta As ComboBox
+    Public WithEvents ICPLabel19 As Label
+    Public WithEvents ICPLabel18 As Label
+    Public WithEvents ICPLabel14 As Label
+    Public WithEvents ICPLabel15 As Label
+    Public WithEvents ICPLabel5 As Label
+    Public WithEvents ICPLabel12 As Label
+    Public WithEvents ICPLabel3 As Label
+    Public WithEvents ICPLabel4 As Label
+    Public WithEvents SIData_report As TextBox
+    Public WithEvents SILabel7 As Label
+    Public WithEvents SIDcSedeAmm As ComboBox
+    Public WithEvents SILabel8 As Label
+    Public WithEvents SIDcSede As ComboBox
+    Public WithEvents SIDcProgetto As ComboBox
+    Public WithEvents SILabel22 As Label
+    Public WithEvents SILabel24 As Label
+    Public WithEvents SILabel10 As Label
+    Public WithEvents SILabel21 As Label
+    Friend WithEvents GroupBox3 As GroupBox
+    Public WithEvents CmdClean8 As Button
+    Public WithEvents SAData As TextBox
+    Public WithEvents SAData_report As TextBox
+    Public WithEvents ScdFrame1 As GroupBox
+    Public WithEvents ScdOption12 As RadioButton
+    Public WithEvents ScdOption11 As RadioButton
+    Public WithEvents ScdOption10 As RadioButton
+    Public WithEvents ScdCheck1 As CheckBox
+    Public WithEvents ScdSaldo1 As TextBox
+    Public WithEvents ScdS_budget As TextBox
+    Public WithEvents ScdDcContatto2 As ComboBox
+    Public WithEvents ScdDCBItem As ComboBox
+    Public WithEvents ScdLabel25 As Label
+    Public WithEvents ScdLabel1 As Label
+    Public WithEvents ScdLabel26 As Label
+    Public WithEvents ScdLabel34 As Label
+    Public WithEvents ScdLabel20 As Label
+    Public WithEvents ScdLabel16 As Label
+    Public WithEvents ScdLabel6 As Label
+    Public WithEvents ScdCommand1 As Button
+    Public WithEvents SALabel7 As Label
+    Public WithEvents ScdFrame4 As GroupBox
+    Public WithEvents ScdNrPr As TextBox
+    Public WithEvents ScdLabel13 As Label
+    Public WithEvents ScdDescription As TextBox
+    Public WithEvents ScdCheck3 As CheckBox
+    Public WithEvents ScdAccountE As TextBox
+End Class

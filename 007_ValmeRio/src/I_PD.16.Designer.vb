@@ -1,0 +1,57 @@
+Partial Class I_PD
+    Inherits System.Windows.Forms.Form
+
+    Public WithEvents AEDCBItem As System.Windows.Forms.ComboBox
+    Public WithEvents AELabel4 As System.Windows.Forms.Label
+    Public WithEvents AELabel3 As System.Windows.Forms.Label
+    Public WithEvents AELabel18 As System.Windows.Forms.Label
+    Public WithEvents AELabel8 As System.Windows.Forms.Label
+    Public WithEvents AELabel13 As System.Windows.Forms.Label
+    Public WithEvents AELabel24 As System.Windows.Forms.Label
+    Public WithEvents AELabel22 As System.Windows.Forms.Label
+    Public WithEvents AELabel2 As System.Windows.Forms.Label
+    Public WithEvents AELabel1 As System.Windows.Forms.Label
+    Public WithEvents AECommand1 As System.Windows.Forms.Button
+    Friend WithEvents TabPage6 As System.Windows.Forms.TabPage
+    Public WithEvents Command1IDP As System.Windows.Forms.Button
+    Public WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Public WithEvents Label4IDP As System.Windows.Forms.Label
+    Public WithEvents Label12IDP As System.Windows.Forms.Label
+    Public WithEvents Label3IDP As System.Windows.Forms.Label
+    Public WithEvents Label13IDP As System.Windows.Forms.Label
+    Public WithEvents Label5IDP As System.Windows.Forms.Label
+    Public WithEvents Label24IDP As System.Windows.Forms.Label
+    Public WithEvents Label22IDP As System.Windows.Forms.Label
+    Public WithEvents Label2IDP As System.Windows.Forms.Label
+    Public WithEvents Label1IDP As System.Windows.Forms.Label
+    Public WithEvents DescriptionIDP As System.Windows.Forms.TextBox
+    Public WithEvents Ref_NrIDP As System.Windows.Forms.TextBox
+    Public WithEvents IddateIDP As System.Windows.Forms.TextBox
+    Public WithEvents IDPDcContatto As System.Windows.Forms.ComboBox
+    Public WithEvents ComboSedeAmmIDP As System.Windows.Forms.ComboBox
+    Public WithEvents ComboSedeIDP As System.Windows.Forms.ComboBox
+    Public WithEvents DcProgettoIDP As System.Windows.Forms.ComboBox
+    Public WithEvents DCBItem2IDP As System.Windows.Forms.ComboBox
+    Public WithEvents DcBitem1IDP As System.Windows.Forms.ComboBox
+    Public WithEvents Frame4IDP As System.Windows.Forms.GroupBox
+    Public WithEvents Label19IDP As System.Windows.Forms.Label
+    Public WithEvents Label7IDP As System.Windows.Forms.Label
+    Public WithEvents Label8IDP As System.Windows.Forms.Label
+    Public WithEvents Label18IDP As System.Windows.Forms.Label
+    Public WithEvents ExchangeRateIDP As System.Windows.Forms.TextBox
+    Public WithEvents NetTransferredIDP As System.Windows.Forms.TextBox
+    Public WithEvents GrossBirrIDP As System.Windows.Forms.TextBox
+    Public WithEvents IDPDcValute As System.Windows.Forms.ComboBox
+    Public WithEvents Label21IDP As System.Windows.Forms.Label
+    Friend WithEvents TabPage5 As System.Windows.Forms.TabPage
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Public WithEvents Nrmov As System.Windows.Forms.TextBox
+    Public WithEvents Label9 As System.Windows.Forms.Label
+    Public WithEvents Button4 As System.Windows.Forms.Button
+    Public WithEvents Eurodare As System.Windows.Forms.TextBox
+    Public WithEvents avere As System.Windows.Forms.TextBox
+    Public WithEvents Euroavere As System.Windows.Forms.TextBox
+    Public WithEvents Label26 As System.Windows.Forms.Label
+    Public WithEvents saldoeuro As System.Windows.Forms.TextBox
+    Public WithEvents Command1 As System.Windows.Forms.Button
+End Class

@@ -1,0 +1,52 @@
+Partial Class I_PD
+    Inherits System.Windows.Forms.Form
+
+    Public WithEvents Label13 As System.Windows.Forms.Label
+    Public WithEvents Label14 As System.Windows.Forms.Label
+    Public WithEvents Label7 As System.Windows.Forms.Label
+    Public WithEvents Data_report As System.Windows.Forms.TextBox
+    Public WithEvents Data As System.Windows.Forms.TextBox
+    Public WithEvents DcProgetto As System.Windows.Forms.ComboBox
+    Public WithEvents ComboSede As System.Windows.Forms.ComboBox
+    Public WithEvents ComboSedeAmm As System.Windows.Forms.ComboBox
+    Public WithEvents Label29 As System.Windows.Forms.Label
+    Public WithEvents Label3 As System.Windows.Forms.Label
+    Public WithEvents Label2 As System.Windows.Forms.Label
+    Public WithEvents Label22 As System.Windows.Forms.Label
+    Public WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents TabControl2 As System.Windows.Forms.TabControl
+    Public WithEvents Button1 As System.Windows.Forms.Button
+    Public WithEvents INC_DcSedeAmm As System.Windows.Forms.ComboBox
+    Public WithEvents INC_GrossBirr As System.Windows.Forms.TextBox
+    Public WithEvents INC_NrPn As System.Windows.Forms.TextBox
+    Public WithEvents INC_IdDate As System.Windows.Forms.TextBox
+    Public WithEvents INC_Command1 As System.Windows.Forms.Button
+    Public WithEvents INC_DcSede As System.Windows.Forms.ComboBox
+    Public WithEvents INC_Label3 As System.Windows.Forms.Label
+    Public WithEvents INC_Label11 As System.Windows.Forms.Label
+    Public WithEvents INC_Label18 As System.Windows.Forms.Label
+    Public WithEvents INC_Label21 As System.Windows.Forms.Label
+    Public WithEvents INC_Label8 As System.Windows.Forms.Label
+    Public WithEvents INC_DcProgetto As System.Windows.Forms.ComboBox
+    Public WithEvents INC_Label13 As System.Windows.Forms.Label
+    Public WithEvents INC_DCBItem_1 As System.Windows.Forms.ComboBox
+    Public WithEvents INC_Label24 As System.Windows.Forms.Label
+    Public WithEvents INC_DCBItem_0 As System.Windows.Forms.ComboBox
+    Public WithEvents INC_Label22 As System.Windows.Forms.Label
+    Public WithEvents INC_Label1 As System.Windows.Forms.Label
+    Public WithEvents INC_Label2 As System.Windows.Forms.Label
+    Public WithEvents Inc_DCValuta As System.Windows.Forms.ComboBox
+    Friend WithEvents TabPage1 As System.Windows.Forms.TabPage
+    Friend WithEvents GroupBox5 As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox6 As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox7 As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox8 As System.Windows.Forms.GroupBox
+    Public WithEvents BPArrPrecedente As System.Windows.Forms.TextBox
+    Public WithEvents BPAltreTratt As System.Windows.Forms.TextBox
+    Public WithEvents BPArrAttuale As System.Windows.Forms.TextBox
+    Public WithEvents BPFrame3 As System.Windows.Forms.GroupBox
+    Public WithEvents BPEmolumentoNetto As System.Windows.Forms.TextBox
+    Public WithEvents BP_NrTr As System.Windows.Forms.TextBox
+    Public WithEvents BPCommand2 As System.Windows.Forms.Button
+    Public WithEvents BPNettoBusta As System.Windows.Forms.TextBox
+End Class

@@ -1,0 +1,49 @@
+Partial Class I_PD
+  Inherits System.Windows.Forms.Form
+
+  Public WithEvents BPLabel34 As Label
+  Public WithEvents BPLabel35 As Label
+  Public WithEvents BPLabel28 As Label
+  Public WithEvents BPAccontiInB As TextBox
+  Public WithEvents BPIrpefNetta As TextBox
+  Public WithEvents BPDcContatto As ComboBox
+  Public WithEvents BPDcProgetto As ComboBox
+  Public WithEvents BPComboSedeAmm As ComboBox
+  Public WithEvents BPComboSede As ComboBox
+  Public WithEvents BPDCIrpef0 As ComboBox
+  Public WithEvents BPDCIrpef1 As ComboBox
+  Public WithEvents BPDCIrpef2 As ComboBox
+  Public WithEvents BPDCIrpef3 As ComboBox
+  Public WithEvents BPDCIrpef4 As ComboBox
+  Public WithEvents BPDCIrpef5 As ComboBox
+  Public WithEvents BPDCIrpef6 As ComboBox
+  Public WithEvents BPDCIrpef7 As ComboBox
+  Public WithEvents BPLabel3 As Label
+  Public WithEvents BPLabel4 As Label
+  Public WithEvents BPLabel36 As Label
+  Public WithEvents BPLabel37 As Label
+  Public WithEvents BPLabel5 As Label
+  Public WithEvents BPLabel38 As Label
+  Public WithEvents BPLabel7 As Label
+  Public WithEvents BPLabel1 As Label
+  Public WithEvents BPLabel6 As Label
+  Public WithEvents BPLabel31 As Label
+  Public WithEvents BPLabel8 As Label
+  Public WithEvents BPLabel27 As Label
+  Public WithEvents BPLabel26 As Label
+  Public WithEvents BPLabel40 As Label
+  Public WithEvents BPFrame2 As GroupBox
+  Public WithEvents BPTotaleAltriFondi As TextBox
+  Public WithEvents BPAltriFondiDatore As TextBox
+  Public WithEvents BPAltriFondiDipendente As TextBox
+  Public WithEvents BPEmolumentolordo As TextBox
+  Public WithEvents BPInailDipendente As TextBox
+  Public WithEvents BPInailDatore As TextBox
+  Public WithEvents BPInailTotale As TextBox
+  Public WithEvents BPInpsTotale As TextBox
+  Public WithEvents BPInpsDatore As TextBox
+  Public WithEvents BPInpsDipendente As TextBox
+  Public WithEvents BPImponibileInps As TextBox
+  Public WithEvents BPImponibileInail As TextBox
+  Public WithEvents BPLabel23 As Label
+End Class

@@ -1,0 +1,54 @@
+Partial Class I_PD
+    Inherits System.Windows.Forms.Form
+
+    Public WithEvents BPLabel15 As Label
+    Public WithEvents BPLabel16 As Label
+    Public WithEvents BPLabel17 As Label
+    Public WithEvents BPLabel18 As Label
+    Public WithEvents BPLabel20 As Label
+    Public WithEvents BPLabel21 As Label
+    Public WithEvents BPLabel10 As Label
+    Public WithEvents BPNrPr As TextBox
+    Public WithEvents BPLabel30 As Label
+    Public WithEvents BPImpIrpef7 As TextBox
+    Public WithEvents BPImpIrpef6 As TextBox
+    Public WithEvents BPImpIrpef5 As TextBox
+    Public WithEvents BPImpIrpef4 As TextBox
+    Public WithEvents BPImpIrpef3 As TextBox
+    Public WithEvents BPImpIrpef0 As TextBox
+    Public WithEvents BPImpIrpef1 As TextBox
+    Public WithEvents BPImpIrpef2 As TextBox
+    Public WithEvents BPDatabusta As TextBox
+    Public WithEvents BPFrame1 As GroupBox
+    Public WithEvents BPOption12 As RadioButton
+    Public WithEvents BPOption11 As RadioButton
+    Public WithEvents BPOption10 As RadioButton
+    Public WithEvents BPEurodepositi As TextBox
+    Public WithEvents BPRef_Nr As TextBox
+    Public WithEvents BPCommand3 As Button
+    Public WithEvents BPDataGrid1 As DataGridView
+    Public WithEvents BPDcDescr As ComboBox
+    Public WithEvents BPDCBItem As ComboBox
+    Public WithEvents BPLabel29 As Label
+    Public WithEvents BPLabel24 As Label
+    Public WithEvents BPLabel2 As Label
+    Public WithEvents BPLabel9 As Label
+    Public WithEvents BPLabel11 As Label
+    Public WithEvents BPLabel12 As Label
+    Public WithEvents BPLabel13 As Label
+    Public WithEvents BPDataReport As TextBox
+    Public WithEvents BPCombo4 As ComboBox
+    Public WithEvents BPCombo1 As ComboBox
+    Public WithEvents BPLabel25 As Label
+    Public WithEvents ToolTip3 As ToolTip
+    Public WithEvents Label35 As Label
+    Friend WithEvents GroupBox9 As GroupBox
+    Friend WithEvents GroupBox10 As GroupBox
+    Public WithEvents ACVLabel21 As Label
+    Friend WithEvents Panel2 As Panel
+    Friend WithEvents BPLGroupBox1 As GroupBox
+    Public WithEvents BPLLabel36 As Label
+    Public WithEvents BPLLabel28 As Label
+    Public WithEvents BPLLabel29 As Label
+    Public WithEvents BPLNrPr As TextBox
+End Class

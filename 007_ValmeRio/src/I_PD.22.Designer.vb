@@ -1,0 +1,60 @@
+Partial Class I_PD
+	Inherits System.Windows.Forms.Form
+#Region "Windows Form Designer generated code "
+	Public WithEvents BPLDCSede As System.Windows.Forms.ComboBox
+	Public WithEvents BPLOneriOng1 As System.Windows.Forms.TextBox
+	Public WithEvents BPLDCSedeAmm As System.Windows.Forms.ComboBox
+	Public WithEvents BPLDCProgetto As System.Windows.Forms.ComboBox
+	Public WithEvents BPLOneriOng2 As System.Windows.Forms.TextBox
+	Public WithEvents BPLLabel21 As System.Windows.Forms.Label
+	Public WithEvents BPLLabel20 As System.Windows.Forms.Label
+	Public WithEvents BPLOneriOng3 As System.Windows.Forms.TextBox
+	Public WithEvents BPLLabel9 As System.Windows.Forms.Label
+	Public WithEvents BPLLabel11 As System.Windows.Forms.Label
+	Public WithEvents BPLOneriOng4 As System.Windows.Forms.TextBox
+	Public WithEvents BPLLabel12 As System.Windows.Forms.Label
+	Public WithEvents BPLLabel13 As System.Windows.Forms.Label
+	Public WithEvents BPLLabel38 As System.Windows.Forms.Label
+	Public WithEvents BPLLabel14 As System.Windows.Forms.Label
+	Public WithEvents BPLLabel2 As System.Windows.Forms.Label
+	Public WithEvents BPLLabel10 As System.Windows.Forms.Label
+	Public WithEvents BPLLabel22 As System.Windows.Forms.Label
+	Public WithEvents BPLLabel7 As System.Windows.Forms.Label
+	Public WithEvents BPLLabel24 As System.Windows.Forms.Label
+	Public WithEvents BPLLabel16 As System.Windows.Forms.Label
+	Public WithEvents BPLLabel8 As System.Windows.Forms.Label
+	Public WithEvents BPLLabelOneri0 As System.Windows.Forms.Label
+	Public WithEvents BPLLabelOneri1 As System.Windows.Forms.Label
+	Public WithEvents BPLLabelOneri2 As System.Windows.Forms.Label
+	Public WithEvents BPLLabelOneri3 As System.Windows.Forms.Label
+	Public WithEvents BPLLabelOneri4 As System.Windows.Forms.Label
+	Public WithEvents BPLLabel15 As System.Windows.Forms.Label
+	Public WithEvents BPLLabel25 As System.Windows.Forms.Label
+	Public WithEvents BPLLabel23 As System.Windows.Forms.Label
+	Public WithEvents BPLLabel37 As System.Windows.Forms.Label
+	Public WithEvents BPLLabel4 As System.Windows.Forms.Label
+	Public WithEvents BPLLabel3 As System.Windows.Forms.Label
+	Public WithEvents BPLLabel1 As System.Windows.Forms.Label
+	Friend WithEvents GroupBox12 As System.Windows.Forms.GroupBox
+	Friend WithEvents TabPage2 As System.Windows.Forms.TabPage
+	Friend WithEvents GroupBox11 As System.Windows.Forms.GroupBox
+	Public WithEvents TRFrame2 As System.Windows.Forms.GroupBox
+	Public WithEvents TRNettoValuta As System.Windows.Forms.TextBox
+	Public WithEvents TRTransfersChargeVal As System.Windows.Forms.TextBox
+	Public WithEvents TRExcRate As System.Windows.Forms.TextBox
+	Public WithEvents TRAmountInCurr As System.Windows.Forms.TextBox
+	Public WithEvents TRDCValute As System.Windows.Forms.ComboBox
+	Public WithEvents TRLabel10 As System.Windows.Forms.Label
+	Public WithEvents TRLabel4 As System.Windows.Forms.Label
+	Public WithEvents TRLabel9 As System.Windows.Forms.Label
+	Public WithEvents TRLabel16 As System.Windows.Forms.Label
+	Public WithEvents TRLabel8 As System.Windows.Forms.Label
+	Public WithEvents TRDescrizione As System.Windows.Forms.TextBox
+	Public WithEvents TRFrame1 As System.Windows.Forms.GroupBox
+	Public WithEvents TRGrossTransferred As System.Windows.Forms.TextBox
+	Public WithEvents TRTransfercharges As System.Windows.Forms.TextBox
+	Public WithEvents TRNetTransferred As System.Windows.Forms.TextBox
+	Public WithEvents TRLabel3 As System.Windows.Forms.Label
+	Public WithEvents TRLabel5 As System.Windows.Forms.Label
+#End Region
+End Class

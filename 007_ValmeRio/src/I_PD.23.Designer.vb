@@ -1,0 +1,51 @@
+Partial Class I_PD
+    Inherits System.Windows.Forms.Form
+
+    Public WithEvents TRLabel7 As System.Windows.Forms.Label
+    Public WithEvents TRCombo4 As System.Windows.Forms.TextBox
+    Public WithEvents TRIddate As System.Windows.Forms.TextBox
+    Public WithEvents TRNumReg As System.Windows.Forms.TextBox
+    Public WithEvents TRCommand1 As System.Windows.Forms.Button
+    Public WithEvents TRDcContatto As System.Windows.Forms.ComboBox
+    Public WithEvents TRDCBanca1 As System.Windows.Forms.ComboBox
+    Public WithEvents TRDcSpese As System.Windows.Forms.ComboBox
+    Public WithEvents TRDCSedeAmm As System.Windows.Forms.ComboBox
+    Public WithEvents TRComboSede As System.Windows.Forms.ComboBox
+    Public WithEvents TRDcProgetto As System.Windows.Forms.ComboBox
+    Public WithEvents TRLabel11 As System.Windows.Forms.Label
+    Public WithEvents TRLabel6 As System.Windows.Forms.Label
+    Public WithEvents TRLabel20 As System.Windows.Forms.Label
+    Public WithEvents TRLabel24 As System.Windows.Forms.Label
+    Public WithEvents TRLabel1 As System.Windows.Forms.Label
+    Public WithEvents TRLabel2 As System.Windows.Forms.Label
+    Public WithEvents TRLabel22 As System.Windows.Forms.Label
+    Public WithEvents TRLabel27 As System.Windows.Forms.Label
+    Public WithEvents TRLabel12 As System.Windows.Forms.Label
+    Public WithEvents TRLabel13 As System.Windows.Forms.Label
+    Public WithEvents TRLabel21 As System.Windows.Forms.Label
+    Friend WithEvents TabPage3 As TabPage
+    Friend WithEvents GroupBox13 As GroupBox
+    Public WithEvents DCCPartner As ComboBox
+    Public WithEvents TRPFrame2 As GroupBox
+    Public WithEvents TRPNettoValuta As TextBox
+    Public WithEvents TRPTransfersChargeVal As TextBox
+    Public WithEvents TRPExcRate As TextBox
+    Public WithEvents TRPAmountInCurr As TextBox
+    Public WithEvents TRPDCValute As ComboBox
+    Public WithEvents TRPLabel10 As Label
+    Public WithEvents TRPLabel4 As Label
+    Public WithEvents TRPLabel9 As Label
+    Public WithEvents TRPLabel16 As Label
+    Public WithEvents TRPLabel8 As Label
+    Public WithEvents TRPDescrizione As TextBox
+    Public WithEvents TRPFrame1 As GroupBox
+    Public WithEvents TRPGrossTransferred As TextBox
+    Public WithEvents TRPTransfercharges As TextBox
+    Public WithEvents TRPNetTransferred As TextBox
+    Public WithEvents TRPLabel3 As Label
+    Public WithEvents TRPLabel5 As Label
+    Public WithEvents TRPLabel7 As Label
+    Public WithEvents TRPIddate As TextBox
+    Public WithEvents TRPNumReg As TextBox
+    Public WithEvents TRPCommand1 As Button
+End Class

@@ -1,0 +1,53 @@
+Partial Class I_PD
+    Inherits System.Windows.Forms.Form
+
+    Public WithEvents TRPDcContatto As System.Windows.Forms.ComboBox
+    Public WithEvents TRPDCBanca1 As System.Windows.Forms.ComboBox
+    Public WithEvents TRPDcSpese As System.Windows.Forms.ComboBox
+    Public WithEvents TRPDCSedeAmm As System.Windows.Forms.ComboBox
+    Public WithEvents TRPComboSede As System.Windows.Forms.ComboBox
+    Public WithEvents TRPDcProgetto As System.Windows.Forms.ComboBox
+    Public WithEvents TRPLabel11 As System.Windows.Forms.Label
+    Public WithEvents TRPLabel6 As System.Windows.Forms.Label
+    Public WithEvents TRPLabel20 As System.Windows.Forms.Label
+    Public WithEvents TRPLabel24 As System.Windows.Forms.Label
+    Public WithEvents TRPLabel1 As System.Windows.Forms.Label
+    Public WithEvents TRPLabel2 As System.Windows.Forms.Label
+    Public WithEvents TRPLabel22 As System.Windows.Forms.Label
+    Public WithEvents TRPLabel27 As System.Windows.Forms.Label
+    Public WithEvents TRPLabel12 As System.Windows.Forms.Label
+    Public WithEvents TRPLabel13 As System.Windows.Forms.Label
+    Public WithEvents TRPLabel21 As System.Windows.Forms.Label
+    Public WithEvents IDP_NrTr As System.Windows.Forms.TextBox
+    Public WithEvents Label40 As System.Windows.Forms.Label
+    Friend WithEvents TabPage4 As System.Windows.Forms.TabPage
+    Friend WithEvents Panel3 As System.Windows.Forms.Panel
+    Public WithEvents RALCommand1 As System.Windows.Forms.Button
+    Public WithEvents RALNrmov As System.Windows.Forms.TextBox
+    Public WithEvents RALFRALme1 As System.Windows.Forms.GroupBox
+    Public WithEvents RALData As System.Windows.Forms.TextBox
+    Public WithEvents RALData_report As System.Windows.Forms.TextBox
+    Public WithEvents RALDcSedeAmm As System.Windows.Forms.ComboBox
+    Public WithEvents RALDcSede As System.Windows.Forms.ComboBox
+    Public WithEvents RALDcProgetto As System.Windows.Forms.ComboBox
+    Public WithEvents RALLabel29 As System.Windows.Forms.Label
+    Public WithEvents RALLabel9 As System.Windows.Forms.Label
+    Public WithEvents RALLabel26 As System.Windows.Forms.Label
+    Public WithEvents RALLabel1 As System.Windows.Forms.Label
+    Public WithEvents RALLabel2 As System.Windows.Forms.Label
+    Public WithEvents RALFrame2 As System.Windows.Forms.GroupBox
+    Public WithEvents RALDcValuta As System.Windows.Forms.ComboBox
+    Public WithEvents RALLabel36 As System.Windows.Forms.Label
+    Public WithEvents RALOption10 As System.Windows.Forms.RadioButton
+    Public WithEvents RALOption11 As System.Windows.Forms.RadioButton
+    Public WithEvents RALTotCPartite As System.Windows.Forms.TextBox
+    Public WithEvents RALOption12 As System.Windows.Forms.RadioButton
+    Public WithEvents RALLabel7 As System.Windows.Forms.Label
+    Public WithEvents RALDCBItem As System.Windows.Forms.ComboBox
+    Public WithEvents RALLabel8 As System.Windows.Forms.Label
+    Public WithEvents RALLabel24 As System.Windows.Forms.Label
+    Public WithEvents RALLabel25 As System.Windows.Forms.Label
+    Public WithEvents RALLabel13 As System.Windows.Forms.Label
+    Public WithEvents RALDescription As System.Windows.Forms.TextBox
+    Public WithEvents RALPagamento As System.Windows.Forms.TextBox
+End Class

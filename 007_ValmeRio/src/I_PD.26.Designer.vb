@@ -1,0 +1,51 @@
+Partial Class I_PD
+    Inherits System.Windows.Forms.Form
+
+    Public WithEvents RALabel40 As System.Windows.Forms.Label
+    Public WithEvents RADcRitenuta As System.Windows.Forms.ComboBox
+    Public WithEvents RADcContatti As System.Windows.Forms.ComboBox
+    Public WithEvents RADcSedeAmm As System.Windows.Forms.ComboBox
+    Public WithEvents RADcSede As System.Windows.Forms.ComboBox
+    Public WithEvents RALabel11 As System.Windows.Forms.Label
+    Public WithEvents RALabel8 As System.Windows.Forms.Label
+    Public WithEvents RALabel3 As System.Windows.Forms.Label
+    Public WithEvents RALabel4 As System.Windows.Forms.Label
+    Public WithEvents RALabel36 As System.Windows.Forms.Label
+    Public WithEvents RALabel37 As System.Windows.Forms.Label
+    Public WithEvents RALabel5 As System.Windows.Forms.Label
+    Public WithEvents RALabel38 As System.Windows.Forms.Label
+    Public WithEvents RALabel1 As System.Windows.Forms.Label
+    Public WithEvents RALabel6 As System.Windows.Forms.Label
+    Public WithEvents RADcProgetto As System.Windows.Forms.ComboBox
+    Public WithEvents Button25 As System.Windows.Forms.Button
+    Public WithEvents ACVNettoCambiato As System.Windows.Forms.TextBox
+    Public WithEvents ACVNumerotransazione_S As System.Windows.Forms.TextBox
+    Public WithEvents ACVNumerotransazione_C As System.Windows.Forms.TextBox
+    Public WithEvents AVCAmountInEuro As System.Windows.Forms.TextBox
+    Public WithEvents ACVIddate As System.Windows.Forms.TextBox
+    Public WithEvents ACVBankcharges As System.Windows.Forms.TextBox
+    Public WithEvents ACVGrossbirr As System.Windows.Forms.TextBox
+    Public WithEvents ACVDcValuta As System.Windows.Forms.ComboBox
+    Public WithEvents ACVDcContatto As System.Windows.Forms.ComboBox
+    Public WithEvents ACVCommand1 As System.Windows.Forms.Button
+    Public WithEvents ACVComboSedeAmm As System.Windows.Forms.ComboBox
+    Public WithEvents ACVComboSede As System.Windows.Forms.ComboBox
+    Public WithEvents ACVDcProgetto As System.Windows.Forms.ComboBox
+    Public WithEvents AVCDCBanca1 As System.Windows.Forms.ComboBox
+    Public WithEvents ACVDcBanca2 As System.Windows.Forms.ComboBox
+    Public WithEvents ACVDcSpese As System.Windows.Forms.ComboBox
+    Public WithEvents ACVLabel3 As System.Windows.Forms.Label
+    Public WithEvents ACVLabel15 As System.Windows.Forms.Label
+    Public WithEvents ACVLabel26 As System.Windows.Forms.Label
+    Public WithEvents ACVLabel14 As System.Windows.Forms.Label
+    Public WithEvents ACVLabel6 As System.Windows.Forms.Label
+    Public WithEvents ACVLabel1 As System.Windows.Forms.Label
+    Public WithEvents ACVLabel2 As System.Windows.Forms.Label
+    Public WithEvents ACVLabel22 As System.Windows.Forms.Label
+    Public WithEvents ACVLabel10 As System.Windows.Forms.Label
+    Public WithEvents ACVLabel18 As System.Windows.Forms.Label
+    Public WithEvents ACVLabel20 As System.Windows.Forms.Label
+    Public WithEvents ACVLabel23 As System.Windows.Forms.Label
+    Public WithEvents ACVLabel24 As System.Windows.Forms.Label
+    Public WithEvents ACVLabel25 As System.Windows.Forms.Label
+End Class

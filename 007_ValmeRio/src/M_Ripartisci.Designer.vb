@@ -1,0 +1,53 @@
+Partial Class M_Ripartisci
+    Inherits System.Windows.Forms.Form
+
+    Public WithEvents Data As TextBox
+    Public WithEvents ComboSedeAmm As ComboBox
+    Public WithEvents ComboSede As ComboBox
+    Public WithEvents DcBItem As ComboBox
+    Public WithEvents DcProgetto As ComboBox
+    Public WithEvents Label14 As Label
+    Public WithEvents Label30 As Label
+    Public WithEvents Label31 As Label
+    Public WithEvents Label8 As Label
+    Public WithEvents Label5 As Label
+    Public WithEvents Label28 As Label
+    Public WithEvents Label24 As Label
+    Public WithEvents Label9 As Label
+    Public WithEvents Label16 As Label
+    Public WithEvents Label15 As Label
+    Public WithEvents Label1 As Label
+    Public WithEvents Label2 As Label
+    Public WithEvents Label22 As Label
+    Public WithEvents Label10 As Label
+    Public WithEvents Label13 As Label
+    Public WithEvents frame5 As GroupBox
+    Public WithEvents ValutaOrigine As TextBox
+    Public WithEvents Riga As TextBox
+    Public WithEvents Nrmov As TextBox
+    Public WithEvents Label23 As Label
+    Public WithEvents Label3 As Label
+    Public WithEvents Frame1 As GroupBox
+    Public WithEvents Text1 As TextBox
+    Public WithEvents PropOrigine As TextBox
+    Public WithEvents TotaleOriginale As TextBox
+    Public WithEvents Command13 As Button
+    Public WithEvents Command2 As Button
+    Public WithEvents Dare As TextBox
+    Public WithEvents Command1 As Button
+    Public WithEvents ProgressBar1 As ProgressBar
+    Public WithEvents Label11 As Label
+    Public WithEvents Label27 As Label
+    Public WithEvents Label26 As Label
+    Public WithEvents Label4 As Label
+    Public WithEvents Frame3 As GroupBox
+    Public WithEvents Ref_Nr As TextBox
+    Public WithEvents DataOrigine As TextBox
+    Public WithEvents DatareportOrigine As TextBox
+    Public WithEvents Label6 As Label
+    Public WithEvents Label12 As Label
+    Public WithEvents Label7 As Label
+    Public WithEvents Frame2 As GroupBox
+    Public WithEvents DataGrid1 As DataGridView
+    Public WithEvents Label21 As Label
+End Class

@@ -1,0 +1,54 @@
+Partial Class MovimentiBadge_filtra
+    Inherits System.Windows.Forms.Form
+
+    Public WithEvents Check3 As System.Windows.Forms.CheckBox
+    Public WithEvents Label37 As System.Windows.Forms.Label
+    Public WithEvents Command2 As System.Windows.Forms.Button
+    Public WithEvents DataContoBadge As System.Windows.Forms.ComboBox
+    Public WithEvents Text1 As System.Windows.Forms.TextBox
+    Public WithEvents Check2 As System.Windows.Forms.CheckBox
+    Public WithEvents Command7 As System.Windows.Forms.Button
+    Public WithEvents Command8 As System.Windows.Forms.Button
+    Public WithEvents DataFine As System.Windows.Forms.TextBox
+    Public WithEvents DataInizio As System.Windows.Forms.TextBox
+    Public WithEvents Check1 As System.Windows.Forms.CheckBox
+    Public WithEvents Europrelievi As System.Windows.Forms.TextBox
+    Public WithEvents Numero As System.Windows.Forms.TextBox
+    Public WithEvents Command1 As System.Windows.Forms.Button
+    Public WithEvents Command18 As System.Windows.Forms.Button
+    Public WithEvents s_euro As System.Windows.Forms.TextBox
+    Public WithEvents s_locale As System.Windows.Forms.TextBox
+    Public WithEvents DataCombo1 As System.Windows.Forms.ComboBox
+    Public WithEvents DataCombo2 As System.Windows.Forms.ComboBox
+    Public WithEvents DataCombo3 As System.Windows.Forms.ComboBox
+    Public WithEvents DCValute As System.Windows.Forms.ComboBox
+    Public WithEvents DataCombo4 As System.Windows.Forms.ComboBox
+    Public WithEvents Label10 As System.Windows.Forms.Label
+    Public WithEvents Label12 As System.Windows.Forms.Label
+    Public WithEvents Label3 As System.Windows.Forms.Label
+    Public WithEvents Label2 As System.Windows.Forms.Label
+    Public WithEvents Label11 As System.Windows.Forms.Label
+    Public WithEvents Label7 As System.Windows.Forms.Label
+    Public WithEvents Label9 As System.Windows.Forms.Label
+    Public WithEvents Label1 As System.Windows.Forms.Label
+    Public WithEvents Label6 As System.Windows.Forms.Label
+    Public WithEvents Label15 As System.Windows.Forms.Label
+    Public WithEvents Label22 As System.Windows.Forms.Label
+    Public WithEvents Label5 As System.Windows.Forms.Label
+    Public WithEvents CheckBox1 As System.Windows.Forms.CheckBox
+    Public WithEvents Label4 As System.Windows.Forms.Label
+    Public WithEvents CheckBox2 As System.Windows.Forms.CheckBox
+    Public WithEvents Label13 As System.Windows.Forms.Label
+    Public WithEvents CheckBox3 As System.Windows.Forms.CheckBox
+    Public WithEvents Label14 As System.Windows.Forms.Label
+    Public WithEvents DCTipoAnagrafica As System.Windows.Forms.ComboBox
+    Public WithEvents Label16 As System.Windows.Forms.Label
+    Public WithEvents DataGridSaldi As System.Windows.Forms.DataGridView
+    Public WithEvents Label32 As System.Windows.Forms.Label
+    Public WithEvents Check9 As System.Windows.Forms.CheckBox
+    Public WithEvents Label17 As System.Windows.Forms.Label
+    Public WithEvents CheckBox4 As System.Windows.Forms.CheckBox
+    Public WithEvents DataGridSaldiBiB As System.Windows.Forms.DataGridView
+    Public WithEvents Label18 As System.Windows.Forms.Label
+    Public WithEvents DataGridSaldiBiB1 As System.Windows.Forms.DataGridView
+End Class

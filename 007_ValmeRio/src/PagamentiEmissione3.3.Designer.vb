@@ -1,0 +1,51 @@
+Partial Class PagamentiEmissione3
+    Inherits System.Windows.Forms.Form
+
+    Public WithEvents Description As System.Windows.Forms.TextBox
+    Public WithEvents Option10 As System.Windows.Forms.RadioButton
+    Public WithEvents Option11 As System.Windows.Forms.RadioButton
+    Public WithEvents Option12 As System.Windows.Forms.RadioButton
+    Public WithEvents RitenutaFiscale As System.Windows.Forms.TextBox
+    Public WithEvents DataFattura As System.Windows.Forms.TextBox
+    Public WithEvents NumeroFattura As System.Windows.Forms.TextBox
+    Public WithEvents DcValute As System.Windows.Forms.ComboBox
+    Public WithEvents DcContatti As System.Windows.Forms.ComboBox
+    Public WithEvents DCBItem As System.Windows.Forms.ComboBox
+    Public WithEvents Label7 As System.Windows.Forms.Label
+    Public WithEvents Label8 As System.Windows.Forms.Label
+    Public WithEvents Label10 As System.Windows.Forms.Label
+    Public WithEvents Label12 As System.Windows.Forms.Label
+    Public WithEvents Label15 As System.Windows.Forms.Label
+    Public WithEvents Label19 As System.Windows.Forms.Label
+    Public WithEvents Label18 As System.Windows.Forms.Label
+    Public WithEvents Label16 As System.Windows.Forms.Label
+    Public WithEvents Label17 As System.Windows.Forms.Label
+    Public WithEvents Valuta As System.Windows.Forms.TextBox
+    Public WithEvents Label9 As System.Windows.Forms.Label
+    Public WithEvents Command7 As System.Windows.Forms.Button
+    Friend WithEvents DataGrid1 As System.Windows.Forms.DataGridView
+    Public WithEvents Label20 As System.Windows.Forms.Label
+    Public WithEvents DcBitemRF As System.Windows.Forms.ComboBox
+    Public WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents DataGrid2 As System.Windows.Forms.DataGridView
+    Public WithEvents Importo As System.Windows.Forms.TextBox
+    Public WithEvents Label25 As System.Windows.Forms.Label
+    Public WithEvents Button2 As System.Windows.Forms.Button
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Public WithEvents ImportoEmissioneBanca As System.Windows.Forms.TextBox
+    Public WithEvents Label27 As System.Windows.Forms.Label
+    Public WithEvents ProgressBar1 As System.Windows.Forms.ProgressBar
+    Public WithEvents Button3 As System.Windows.Forms.Button
+    Friend WithEvents TabControl1 As System.Windows.Forms.TabControl
+    Friend WithEvents TabPage1 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage2 As System.Windows.Forms.TabPage
+    Friend WithEvents DataGridCVS As System.Windows.Forms.DataGridView
+    Public WithEvents ImportoVal As System.Windows.Forms.TextBox
+    Public WithEvents Label36 As System.Windows.Forms.Label
+    Public WithEvents Sportello As System.Windows.Forms.TextBox
+    Public WithEvents Label37 As System.Windows.Forms.Label
+    Friend WithEvents CheckEuro As System.Windows.Forms.CheckBox
+    Friend WithEvents CheckSepa As System.Windows.Forms.CheckBox
+    Friend WithEvents TabPage3 As System.Windows.Forms.TabPage
+    Friend WithEvents DataGrid3 As System.Windows.Forms.DataGridView
+End Class

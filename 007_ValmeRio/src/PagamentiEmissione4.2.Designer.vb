@@ -1,0 +1,52 @@
+Partial Class PagamentiEmissione4
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents CheckEstero As System.Windows.Forms.CheckBox
+    Public WithEvents ImportoPagamenti As System.Windows.Forms.TextBox
+    Public WithEvents DCBanca As System.Windows.Forms.ComboBox
+    Public WithEvents lblLabels1 As System.Windows.Forms.Label
+    Public WithEvents lblLabels2 As System.Windows.Forms.Label
+    Public WithEvents Label3 As System.Windows.Forms.Label
+    Public WithEvents CCorr As System.Windows.Forms.TextBox
+    Public WithEvents Label2 As System.Windows.Forms.Label
+    Public WithEvents NomeB As System.Windows.Forms.TextBox
+    Public WithEvents Label1 As System.Windows.Forms.Label
+    Public WithEvents IbanSwift As System.Windows.Forms.TextBox
+    Public WithEvents TextBox2 As System.Windows.Forms.TextBox
+    Public WithEvents lblLabels0 As System.Windows.Forms.Label
+    Public WithEvents DcProgetto As System.Windows.Forms.ComboBox
+    Public WithEvents Label29 As System.Windows.Forms.Label
+    Public WithEvents Label22 As System.Windows.Forms.Label
+    Public WithEvents ComboSede As System.Windows.Forms.ComboBox
+    Public WithEvents Label56 As System.Windows.Forms.Label
+    Public WithEvents Description As System.Windows.Forms.TextBox
+    Public WithEvents DcValute As System.Windows.Forms.ComboBox
+    Public WithEvents DCBItem As System.Windows.Forms.ComboBox
+    Public WithEvents Label16 As System.Windows.Forms.Label
+    Public WithEvents Label17 As System.Windows.Forms.Label
+    Public WithEvents Valuta As System.Windows.Forms.TextBox
+    Public WithEvents Label9 As System.Windows.Forms.Label
+    Public WithEvents Command7 As System.Windows.Forms.Button
+    Friend WithEvents DataGrid1 As System.Windows.Forms.DataGridView
+    Public WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents DataGrid2 As System.Windows.Forms.DataGridView
+    Public WithEvents Importo As System.Windows.Forms.TextBox
+    Public WithEvents Label25 As System.Windows.Forms.Label
+    Public WithEvents Button2 As System.Windows.Forms.Button
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Public WithEvents ImportoEmissioneBanca As System.Windows.Forms.TextBox
+    Public WithEvents Label27 As System.Windows.Forms.Label
+    Public WithEvents Button3 As System.Windows.Forms.Button
+    Public WithEvents ImportoVal As System.Windows.Forms.TextBox
+    Public WithEvents Label36 As System.Windows.Forms.Label
+    Friend WithEvents CheckEuro As System.Windows.Forms.CheckBox
+    Friend WithEvents CheckSepa As System.Windows.Forms.CheckBox
+    Public WithEvents Label28 As System.Windows.Forms.Label
+    Public WithEvents MioBic As System.Windows.Forms.TextBox
+    Public WithEvents DSwift As System.Windows.Forms.TextBox
+    Public WithEvents Label4 As System.Windows.Forms.Label
+    Public WithEvents Label5 As System.Windows.Forms.Label
+    Public WithEvents DCCorr As System.Windows.Forms.TextBox
+    Public WithEvents Label6 As System.Windows.Forms.Label
+    Public WithEvents DIban As System.Windows.Forms.TextBox
+End Class

@@ -1,0 +1,166 @@
+Partial Friend Class PercipientiInserimento_14
+    Inherits System.Windows.Forms.Form
+
+    ''' <summary>
+    ''' Sets the caption of every label on the form for the client language. Each branch assigns the
+    ''' same 26 labels, so a label added to one branch must be added to all. Otherwise it keeps the
+    ''' text of the previous language, or its designer text if this runs only once.
+    ''' </summary>
+    Private Sub TraduciFormPercipientiInserimento()
+        ' An assignment that raises an error is skipped and the rest still run, so one failing
+        ' label leaves the others translated and the form still opens.
+        On Error Resume Next
+        ' The codes are matched as exact strings, so a lower-case or padded code, an empty string
+        ' or Nothing all fall through to the Italian captions.
+        Select Case Id_LinguaClient
+            ' The English texts are kept short, so each must still fit the label width set in the
+            ' designer.
+            Case "EN"
+                Label1.Text = "Deb/Creditor"
+                Label10.Text = "Amount"
+                Label11.Text = "Date Document"
+                Label12.Text = "Description"
+                Label13.Text = "Ref. Nr."
+                Label14.Text = "Tax rate"
+                Label15.Text = "Total Taxable"
+                ' This abbreviation is the same in every language except Italian, which spaces and
+                ' capitalises it differently. Keep it in step if the designer text changes.
+                Label16.Text = "Pr.Nt."
+                Label24.Text = "Project A ----> Z"
+                Label25.Text = "Digits - B.Items"
+                Label26.Text = "Clear filters"
+                Label28.Text = "Net to Pay"
+                Label3.Text = "Debit or Credit"
+                Label31.Text = "VAT"
+                Label35.Text = "Transaction Nr."
+                Label36.Text = "Inserting Withholded"
+                Label37.Text = "Report Date"
+                Label38.Text = "Project"
+                Label4.Text = "Record Date"
+                Label40.Text = "Withholding Tax"
+                ' Label15 and Label44 are separate controls that both read "Total Taxable" in
+                ' English. They differ in the other languages, so they cannot share one caption.
+                Label44.Text = "Total Taxable"
+                Label5.Text = "Branch"
+                Label6.Text = "Field"
+                Label7.Text = "Currency"
+                Label8.Text = "Doc. Number"
+                Label9.Text = "Budget Item"
+            Case "ES"
+                Label1.Text = "Deb/Acreedor"
+                Label10.Text = "Importe"
+                Label11.Text = "Fecha del documento"
+                Label12.Text = "Descripción"
+                Label13.Text = "Ref. Nº."
+                Label14.Text = "Tarifa impuestos renta personal"
+                Label15.Text = "Total imponible"
+                Label16.Text = "Pr.Nt."
+                Label24.Text = "Proyecto A ----> Z"
+                Label25.Text = "Dígitos - B.Itens"
+                Label26.Text = "Limpiar Filtros"
+                Label28.Text = "Net pagar"
+                Label3.Text = "Débito o Crédito"
+                Label31.Text = "IVA"
+                Label35.Text = "Transacción Número"
+                Label36.Text = "Inserción perceptor"
+                Label37.Text = "Informe Fecha"
+                Label38.Text = "Proyecto"
+                Label4.Text = "Fecha de Registro"
+                Label40.Text = "Retención de impuestos"
+                Label44.Text = "Imp total."
+                Label5.Text = "Rama Principal"
+                Label6.Text = "Rama Adm."
+                Label7.Text = "Moneda"
+                Label8.Text = "Doc. Número"
+                Label9.Text = "Itens de orçamento"
+            ' Portuguese is selected by "PO", not "PT". A client configured with "PT" gets the
+            ' Italian captions.
+            Case "PO"
+                Label1.Text = "Cre/Devedores"
+                Label10.Text = "Valor"
+                Label11.Text = "Data do documento"
+                Label12.Text = "Descrição"
+                Label13.Text = "Ref. Nº"
+                Label14.Text = "Taxa de IRS"
+                Label15.Text = "Total Tributável"
+                Label16.Text = "Pr.Nt."
+                Label24.Text = "Projeto A ----> Z"
+                Label25.Text = "Dígitos - B.Artículos"
+                Label26.Text = "Limpar filtros"
+                Label28.Text = "Pagamento Líquido"
+                Label3.Text = "Dívida ou Reversão"
+                Label31.Text = "IVA"
+                Label35.Text = "Transações Número"
+                Label36.Text = "Inserindo percipient"
+                Label37.Text = "Data do relatório"
+                Label38.Text = "Projeto"
+                Label4.Text = "Data de Entrada"
+                Label40.Text = "Retido na Fonte"
+                Label44.Text = "Total de Imp."
+                Label5.Text = "Filial Comp."
+                Label6.Text = "Filial debitado"
+                Label7.Text = "Moeda"
+                Label8.Text = "Número Doc."
+                Label9.Text = "Artículos presupuestarios"
+            Case "FR"
+                Label1.Text = "Déb/Créancier"
+                Label10.Text = "Montant"
+                Label11.Text = "Date de document"
+                Label12.Text = "Description"
+                Label13.Text = "Réf. N°"
+                Label14.Text = "Taux d'impôt sur le revenu des particuliers"
+                Label15.Text = "Total taxable"
+                Label16.Text = "Pr.Nt."
+                Label24.Text = "Projet A ----> Z"
+                Label25.Text = "Chiffres - B.Items"
+                Label26.Text = "Effacer les filtres"
+                Label28.Text = "Bulletin paie net"
+                Label3.Text = "Dette ou Reversal"
+                Label31.Text = "T.V.A."
+                Label35.Text = "Transactions Nombre"
+                Label36.Text = "Insertion percipient"
+                Label37.Text = "Date du rapport"
+                Label38.Text = "Projet"
+                Label4.Text = "Date d'inscription"
+                Label40.Text = "Retenue à la source"
+                Label44.Text = "Total Imp."
+                Label5.Text = "Branche Compétence"
+                Label6.Text = "Branche Adm"
+                Label7.Text = "Devise"
+                Label8.Text = "Nombre Doc."
+                Label9.Text = "Postes budgétaires"
+            ' Italian is the fallback for every code not listed above, so it must always be
+            ' complete. A new language needs its own Case placed above this one.
+            Case Else
+                ' Here the debit/credit party is labelled as supplier only, unlike the two-sided
+                ' wording in the other languages.
+                Label1.Text = "Fornitore"
+                Label10.Text = "Importo"
+                Label11.Text = "Data Documento"
+                Label12.Text = "Descrizione"
+                Label13.Text = "Ref. Nr."
+                Label14.Text = "Aliquota Irpef"
+                Label15.Text = "Totale  Imponibile"
+                Label16.Text = "PR. Nt."
+                Label24.Text = "Progetto A---->Z"
+                Label25.Text = "Digit B.Items"
+                Label26.Text = "Elimina Filtri"
+                Label28.Text = "Netto da Pagare"
+                Label3.Text = "Debito o Storno"
+                Label31.Text = "I.v.a."
+                Label35.Text = "Numero transazione"
+                Label36.Text = "Inserimento  Percipienti"
+                Label37.Text = "Data report"
+                Label38.Text = "Progetto"
+                Label4.Text = "Data Registrazione"
+                Label40.Text = "Ritenuta Fiscale"
+                Label44.Text = "Totale Imp."
+                Label5.Text = "Sede Competenza"
+                Label6.Text = "Sede Amministrativa"
+                Label7.Text = "Valuta"
+                Label8.Text = "Numero Doc."
+                Label9.Text = "Budget Item"
+        End Select
+
+    End Sub
+End Class

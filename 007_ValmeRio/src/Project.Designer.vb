@@ -1,0 +1,57 @@
+Partial Class Project
+    Inherits System.Windows.Forms.Form
+
+    Public WithEvents QuotaVal As System.Windows.Forms.TextBox
+    Public WithEvents GiorniFR As System.Windows.Forms.TextBox
+    Public WithEvents QuotaTerzi As System.Windows.Forms.TextBox
+    Public WithEvents Check2 As System.Windows.Forms.CheckBox
+    Public WithEvents Giorni As System.Windows.Forms.TextBox
+    Public WithEvents QuotaOng As System.Windows.Forms.TextBox
+    Public WithEvents Check1 As System.Windows.Forms.CheckBox
+    Public WithEvents tipo As System.Windows.Forms.TextBox
+    Public WithEvents Number As System.Windows.Forms.TextBox
+    Public WithEvents Description As System.Windows.Forms.TextBox
+    Public WithEvents Iddatestart As System.Windows.Forms.TextBox
+    Public WithEvents Iddateend As System.Windows.Forms.TextBox
+    Public WithEvents Text1 As System.Windows.Forms.TextBox
+    Public WithEvents Text2 As System.Windows.Forms.TextBox
+    Public WithEvents IdDateProroga As System.Windows.Forms.TextBox
+    Public WithEvents Titolobreve As System.Windows.Forms.TextBox
+    Public WithEvents Command2 As System.Windows.Forms.Button
+    Public WithEvents DataCombo1 As System.Windows.Forms.ComboBox
+    Public WithEvents DataCombo3 As System.Windows.Forms.ComboBox
+    Public WithEvents DataComboStato As System.Windows.Forms.ComboBox
+    Public WithEvents DcFinanziatore As System.Windows.Forms.ComboBox
+    Public WithEvents DcAreaBil As System.Windows.Forms.ComboBox
+    Public WithEvents DCProgetto As System.Windows.Forms.ComboBox
+    Public WithEvents AxDataCombo1 As System.Windows.Forms.ComboBox
+    Public WithEvents Label33 As System.Windows.Forms.Label
+    Public WithEvents Label32 As System.Windows.Forms.Label
+    Public WithEvents Label31 As System.Windows.Forms.Label
+    Public WithEvents Label26 As System.Windows.Forms.Label
+    Public WithEvents Label6 As System.Windows.Forms.Label
+    Public WithEvents Label20 As System.Windows.Forms.Label
+    Public WithEvents Label30 As System.Windows.Forms.Label
+    Public WithEvents Label29 As System.Windows.Forms.Label
+    Public WithEvents Label27 As System.Windows.Forms.Label
+    Public WithEvents Label25 As System.Windows.Forms.Label
+    Public WithEvents Label24 As System.Windows.Forms.Label
+    Public WithEvents Label23 As System.Windows.Forms.Label
+    Public WithEvents Label22 As System.Windows.Forms.Label
+    Public WithEvents Label19 As System.Windows.Forms.Label
+    Public WithEvents Label18 As System.Windows.Forms.Label
+    Public WithEvents Label7 As System.Windows.Forms.Label
+    Public WithEvents Label5 As System.Windows.Forms.Label
+    Public WithEvents Label4 As System.Windows.Forms.Label
+    Public WithEvents Label3 As System.Windows.Forms.Label
+    Public WithEvents Label2 As System.Windows.Forms.Label
+    Public WithEvents Label1 As System.Windows.Forms.Label
+    Public WithEvents Label8 As System.Windows.Forms.Label
+    Public WithEvents Label12 As System.Windows.Forms.Label
+    Public WithEvents Label13 As System.Windows.Forms.Label
+    Public WithEvents Label14 As System.Windows.Forms.Label
+    Public WithEvents Label15 As System.Windows.Forms.Label
+    Public WithEvents Label17 As System.Windows.Forms.Label
+    Public WithEvents Frame1 As System.Windows.Forms.GroupBox
+    Public WithEvents Data0 As System.Windows.Forms.TextBox
+End Class

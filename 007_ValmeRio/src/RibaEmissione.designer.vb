@@ -1,0 +1,361 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> Partial Class RibaEmissione
+#Region "Codice generato da Progettazione Windows Form "
+	Inherits System.Windows.Forms.Form
+	
+	'Form esegue l'override del metodo Dispose per pulire l'elenco dei componenti.
+	<System.Diagnostics.DebuggerNonUserCode()> Protected Overloads Overrides Sub Dispose(ByVal Disposing As Boolean)
+		If Disposing Then
+			If Not components Is Nothing Then
+				components.Dispose()
+			End If
+		End If
+		MyBase.Dispose(Disposing)
+	End Sub
+	
+	'Richiesto da Progettazione Windows Form
+	Private components As System.ComponentModel.IContainer
+	Public ToolTip1 As System.Windows.Forms.ToolTip
+	Public WithEvents TotaleCapienza As System.Windows.Forms.TextBox
+	Public WithEvents TotalePortafoglio As System.Windows.Forms.TextBox
+	Public WithEvents Command4 As System.Windows.Forms.Button
+	Public WithEvents Command2 As System.Windows.Forms.Button
+	Public WithEvents Command1 As System.Windows.Forms.Button
+	Public WithEvents ImportoEmissione As System.Windows.Forms.TextBox
+	Public WithEvents Data As System.Windows.Forms.TextBox
+	Public WithEvents Elenco As New System.Data.DataTable
+	Public WithEvents DataGrid1 As System.Windows.Forms.DataGridView
+    Public WithEvents DataGrid2 As DataGridView
+    Public WithEvents Frame2 As System.Windows.Forms.GroupBox
+	Public WithEvents DCBItem As System.Windows.Forms.ComboBox
+	Public WithEvents lblLabels4 As System.Windows.Forms.Label
+	Public WithEvents lblLabels3 As System.Windows.Forms.Label
+	Public WithEvents lblLabels2 As System.Windows.Forms.Label
+	Public WithEvents lblLabels0 As System.Windows.Forms.Label
+	Public WithEvents lblLabels1 As System.Windows.Forms.Label
+	Public WithEvents Label21 As System.Windows.Forms.Label
+	'NOTA: la procedura che segue è richiesta da Progettazione Windows Form
+	'Può essere modificata in Progettazione Windows Form.
+	'Non modificarla nell'editor del codice.
+	<System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(RibaEmissione))
+        Me.ToolTip1 = New System.Windows.Forms.ToolTip(Me.components)
+        Me.TotaleCapienza = New System.Windows.Forms.TextBox()
+        Me.TotalePortafoglio = New System.Windows.Forms.TextBox()
+        Me.Command4 = New System.Windows.Forms.Button()
+        Me.Command2 = New System.Windows.Forms.Button()
+        Me.Command1 = New System.Windows.Forms.Button()
+        Me.ImportoEmissione = New System.Windows.Forms.TextBox()
+        Me.Data = New System.Windows.Forms.TextBox()
+        Me.Frame2 = New System.Windows.Forms.GroupBox()
+        Me.DataGrid1 = New System.Windows.Forms.DataGridView()
+        Me.DataGrid2 = New System.Windows.Forms.DataGridView()
+        Me.DCBItem = New System.Windows.Forms.ComboBox()
+        Me.lblLabels4 = New System.Windows.Forms.Label()
+        Me.lblLabels3 = New System.Windows.Forms.Label()
+        Me.lblLabels2 = New System.Windows.Forms.Label()
+        Me.lblLabels0 = New System.Windows.Forms.Label()
+        Me.lblLabels1 = New System.Windows.Forms.Label()
+        Me.Label21 = New System.Windows.Forms.Label()
+        Me.Frame2.SuspendLayout()
+        CType(Me.DataGrid1, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.DataGrid2, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.SuspendLayout()
+        '
+        'TotaleCapienza
+        '
+        Me.TotaleCapienza.AcceptsReturn = True
+        Me.TotaleCapienza.BackColor = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(192, Byte), Integer))
+        Me.TotaleCapienza.Cursor = System.Windows.Forms.Cursors.IBeam
+        Me.TotaleCapienza.ForeColor = System.Drawing.SystemColors.WindowText
+        Me.TotaleCapienza.Location = New System.Drawing.Point(611, 448)
+        Me.TotaleCapienza.MaxLength = 0
+        Me.TotaleCapienza.Name = "TotaleCapienza"
+        Me.TotaleCapienza.ReadOnly = True
+        Me.TotaleCapienza.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.TotaleCapienza.Size = New System.Drawing.Size(89, 20)
+        Me.TotaleCapienza.TabIndex = 15
+        Me.TotaleCapienza.TabStop = False
+        Me.TotaleCapienza.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+        '
+        'TotalePortafoglio
+        '
+        Me.TotalePortafoglio.AcceptsReturn = True
+        Me.TotalePortafoglio.BackColor = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(192, Byte), Integer))
+        Me.TotalePortafoglio.Cursor = System.Windows.Forms.Cursors.IBeam
+        Me.TotalePortafoglio.ForeColor = System.Drawing.SystemColors.WindowText
+        Me.TotalePortafoglio.Location = New System.Drawing.Point(612, 494)
+        Me.TotalePortafoglio.MaxLength = 0
+        Me.TotalePortafoglio.Name = "TotalePortafoglio"
+        Me.TotalePortafoglio.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.TotalePortafoglio.Size = New System.Drawing.Size(89, 20)
+        Me.TotalePortafoglio.TabIndex = 13
+        Me.TotalePortafoglio.TabStop = False
+        Me.TotalePortafoglio.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+        '
+        'Command4
+        '
+        Me.Command4.BackColor = System.Drawing.SystemColors.Control
+        Me.Command4.Cursor = System.Windows.Forms.Cursors.Default
+        Me.Command4.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.Command4.Image = CType(resources.GetObject("Command4.Image"), System.Drawing.Image)
+        Me.Command4.Location = New System.Drawing.Point(922, 448)
+        Me.Command4.Name = "Command4"
+        Me.Command4.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.Command4.Size = New System.Drawing.Size(89, 65)
+        Me.Command4.TabIndex = 12
+        Me.Command4.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+        Me.Command4.UseVisualStyleBackColor = False
+        '
+        'Command2
+        '
+        Me.Command2.BackColor = System.Drawing.SystemColors.Control
+        Me.Command2.Cursor = System.Windows.Forms.Cursors.Default
+        Me.Command2.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.Command2.Image = CType(resources.GetObject("Command2.Image"), System.Drawing.Image)
+        Me.Command2.Location = New System.Drawing.Point(832, 448)
+        Me.Command2.Name = "Command2"
+        Me.Command2.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.Command2.Size = New System.Drawing.Size(89, 65)
+        Me.Command2.TabIndex = 11
+        Me.Command2.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+        Me.Command2.UseVisualStyleBackColor = False
+        '
+        'Command1
+        '
+        Me.Command1.BackColor = System.Drawing.SystemColors.Control
+        Me.Command1.Cursor = System.Windows.Forms.Cursors.Default
+        Me.Command1.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.Command1.Image = CType(resources.GetObject("Command1.Image"), System.Drawing.Image)
+        Me.Command1.Location = New System.Drawing.Point(744, 448)
+        Me.Command1.Name = "Command1"
+        Me.Command1.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.Command1.Size = New System.Drawing.Size(89, 65)
+        Me.Command1.TabIndex = 10
+        Me.Command1.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+        Me.Command1.UseVisualStyleBackColor = False
+        Me.Command1.Visible = False
+        '
+        'ImportoEmissione
+        '
+        Me.ImportoEmissione.AcceptsReturn = True
+        Me.ImportoEmissione.BackColor = System.Drawing.Color.White
+        Me.ImportoEmissione.Cursor = System.Windows.Forms.Cursors.IBeam
+        Me.ImportoEmissione.ForeColor = System.Drawing.SystemColors.WindowText
+        Me.ImportoEmissione.Location = New System.Drawing.Point(612, 471)
+        Me.ImportoEmissione.MaxLength = 0
+        Me.ImportoEmissione.Name = "ImportoEmissione"
+        Me.ImportoEmissione.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.ImportoEmissione.Size = New System.Drawing.Size(89, 20)
+        Me.ImportoEmissione.TabIndex = 9
+        Me.ImportoEmissione.TabStop = False
+        Me.ImportoEmissione.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+        '
+        'Data
+        '
+        Me.Data.AcceptsReturn = True
+        Me.Data.BackColor = System.Drawing.Color.White
+        Me.Data.Cursor = System.Windows.Forms.Cursors.IBeam
+        Me.Data.ForeColor = System.Drawing.SystemColors.WindowText
+        Me.Data.Location = New System.Drawing.Point(88, 472)
+        Me.Data.MaxLength = 0
+        Me.Data.Name = "Data"
+        Me.Data.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.Data.Size = New System.Drawing.Size(65, 20)
+        Me.Data.TabIndex = 7
+        Me.Data.TabStop = False
+        Me.Data.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
+        '
+        'Frame2
+        '
+        Me.Frame2.BackColor = System.Drawing.SystemColors.Control
+        Me.Frame2.Controls.Add(Me.DataGrid1)
+        Me.Frame2.Controls.Add(Me.DataGrid2)
+        Me.Frame2.ForeColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(128, Byte), Integer))
+        Me.Frame2.Location = New System.Drawing.Point(0, 32)
+        Me.Frame2.Name = "Frame2"
+        Me.Frame2.Padding = New System.Windows.Forms.Padding(0)
+        Me.Frame2.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.Frame2.Size = New System.Drawing.Size(1017, 409)
+        Me.Frame2.TabIndex = 1
+        Me.Frame2.TabStop = False
+        '
+        'DataGrid1
+        '
+        Me.DataGrid1.AllowUserToAddRows = False
+        Me.DataGrid1.AllowUserToDeleteRows = False
+        Me.DataGrid1.AllowUserToOrderColumns = True
+        Me.DataGrid1.BackgroundColor = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(192, Byte), Integer))
+        Me.DataGrid1.ColumnHeadersBorderStyle = System.Windows.Forms.DataGridViewHeaderBorderStyle.[Single]
+        Me.DataGrid1.EditMode = System.Windows.Forms.DataGridViewEditMode.EditProgrammatically
+        Me.DataGrid1.Location = New System.Drawing.Point(8, 16)
+        Me.DataGrid1.Name = "DataGrid1"
+        Me.DataGrid1.ReadOnly = True
+        Me.DataGrid1.RowHeadersWidth = 20
+        Me.DataGrid1.RowTemplate.DefaultCellStyle.BackColor = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(192, Byte), Integer))
+        Me.DataGrid1.RowTemplate.DefaultCellStyle.ForeColor = System.Drawing.Color.Black
+        Me.DataGrid1.RowTemplate.DefaultCellStyle.SelectionBackColor = System.Drawing.Color.LightGray
+        Me.DataGrid1.RowTemplate.DefaultCellStyle.SelectionForeColor = System.Drawing.Color.Black
+        Me.DataGrid1.RowTemplate.DefaultCellStyle.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
+        Me.DataGrid1.RowTemplate.Height = 18
+        Me.DataGrid1.RowTemplate.ReadOnly = True
+        Me.DataGrid1.RowTemplate.Resizable = System.Windows.Forms.DataGridViewTriState.[True]
+        Me.DataGrid1.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
+        Me.DataGrid1.ShowCellErrors = False
+        Me.DataGrid1.ShowEditingIcon = False
+        Me.DataGrid1.ShowRowErrors = False
+        Me.DataGrid1.Size = New System.Drawing.Size(801, 385)
+        Me.DataGrid1.StandardTab = True
+        Me.DataGrid1.TabIndex = 2
+        Me.DataGrid1.TabStop = False
+        Me.DataGrid1.VirtualMode = True
+        '
+        'DataGrid2
+        '
+        Me.DataGrid2.AllowUserToAddRows = False
+        Me.DataGrid2.AllowUserToDeleteRows = False
+        Me.DataGrid2.AllowUserToOrderColumns = True
+        Me.DataGrid2.BackgroundColor = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(192, Byte), Integer))
+        Me.DataGrid2.ColumnHeadersBorderStyle = System.Windows.Forms.DataGridViewHeaderBorderStyle.[Single]
+        Me.DataGrid2.EditMode = System.Windows.Forms.DataGridViewEditMode.EditProgrammatically
+        Me.DataGrid2.Location = New System.Drawing.Point(808, 16)
+        Me.DataGrid2.Name = "DataGrid2"
+        Me.DataGrid2.ReadOnly = True
+        Me.DataGrid2.RowHeadersWidth = 20
+        Me.DataGrid2.RowTemplate.DefaultCellStyle.BackColor = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(192, Byte), Integer))
+        Me.DataGrid2.RowTemplate.DefaultCellStyle.ForeColor = System.Drawing.Color.Black
+        Me.DataGrid2.RowTemplate.DefaultCellStyle.SelectionBackColor = System.Drawing.Color.LightGray
+        Me.DataGrid2.RowTemplate.DefaultCellStyle.SelectionForeColor = System.Drawing.Color.Black
+        Me.DataGrid2.RowTemplate.DefaultCellStyle.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
+        Me.DataGrid2.RowTemplate.Height = 16
+        Me.DataGrid2.RowTemplate.ReadOnly = True
+        Me.DataGrid2.RowTemplate.Resizable = System.Windows.Forms.DataGridViewTriState.[True]
+        Me.DataGrid2.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
+        Me.DataGrid2.ShowCellErrors = False
+        Me.DataGrid2.ShowEditingIcon = False
+        Me.DataGrid2.ShowRowErrors = False
+        Me.DataGrid2.Size = New System.Drawing.Size(201, 385)
+        Me.DataGrid2.StandardTab = True
+        Me.DataGrid2.TabIndex = 4
+        Me.DataGrid2.TabStop = False
+        Me.DataGrid2.VirtualMode = True
+        '
+        'DCBItem
+        '
+        Me.DCBItem.FormattingEnabled = True
+        Me.DCBItem.Location = New System.Drawing.Point(88, 446)
+        Me.DCBItem.Name = "DCBItem"
+        Me.DCBItem.Size = New System.Drawing.Size(392, 21)
+        Me.DCBItem.TabIndex = 0
+        '
+        'lblLabels4
+        '
+        Me.lblLabels4.BackColor = System.Drawing.SystemColors.Control
+        Me.lblLabels4.Cursor = System.Windows.Forms.Cursors.Default
+        Me.lblLabels4.ForeColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(128, Byte), Integer))
+        Me.lblLabels4.Location = New System.Drawing.Point(480, 450)
+        Me.lblLabels4.Name = "lblLabels4"
+        Me.lblLabels4.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.lblLabels4.Size = New System.Drawing.Size(113, 17)
+        Me.lblLabels4.TabIndex = 16
+        Me.lblLabels4.Text = "Total Allowed"
+        '
+        'lblLabels3
+        '
+        Me.lblLabels3.BackColor = System.Drawing.SystemColors.Control
+        Me.lblLabels3.Cursor = System.Windows.Forms.Cursors.Default
+        Me.lblLabels3.ForeColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(128, Byte), Integer))
+        Me.lblLabels3.Location = New System.Drawing.Point(480, 496)
+        Me.lblLabels3.Name = "lblLabels3"
+        Me.lblLabels3.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.lblLabels3.Size = New System.Drawing.Size(126, 17)
+        Me.lblLabels3.TabIndex = 14
+        Me.lblLabels3.Text = "Total available"
+        '
+        'lblLabels2
+        '
+        Me.lblLabels2.BackColor = System.Drawing.SystemColors.Control
+        Me.lblLabels2.Cursor = System.Windows.Forms.Cursors.Default
+        Me.lblLabels2.ForeColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(128, Byte), Integer))
+        Me.lblLabels2.Location = New System.Drawing.Point(480, 473)
+        Me.lblLabels2.Name = "lblLabels2"
+        Me.lblLabels2.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.lblLabels2.Size = New System.Drawing.Size(126, 17)
+        Me.lblLabels2.TabIndex = 8
+        Me.lblLabels2.Text = "Disposal amount"
+        '
+        'lblLabels0
+        '
+        Me.lblLabels0.BackColor = System.Drawing.SystemColors.Control
+        Me.lblLabels0.Cursor = System.Windows.Forms.Cursors.Default
+        Me.lblLabels0.ForeColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(128, Byte), Integer))
+        Me.lblLabels0.Location = New System.Drawing.Point(9, 473)
+        Me.lblLabels0.Name = "lblLabels0"
+        Me.lblLabels0.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.lblLabels0.Size = New System.Drawing.Size(121, 17)
+        Me.lblLabels0.TabIndex = 6
+        Me.lblLabels0.Text = "Due Date"
+        '
+        'lblLabels1
+        '
+        Me.lblLabels1.BackColor = System.Drawing.SystemColors.Control
+        Me.lblLabels1.Cursor = System.Windows.Forms.Cursors.Default
+        Me.lblLabels1.ForeColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(128, Byte), Integer))
+        Me.lblLabels1.Location = New System.Drawing.Point(8, 450)
+        Me.lblLabels1.Name = "lblLabels1"
+        Me.lblLabels1.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.lblLabels1.Size = New System.Drawing.Size(65, 17)
+        Me.lblLabels1.TabIndex = 5
+        Me.lblLabels1.Text = "Account"
+        '
+        'Label21
+        '
+        Me.Label21.BackColor = System.Drawing.Color.FromArgb(CType(CType(128, Byte), Integer), CType(CType(128, Byte), Integer), CType(CType(255, Byte), Integer))
+        Me.Label21.Cursor = System.Windows.Forms.Cursors.Default
+        Me.Label21.Font = New System.Drawing.Font("Arial", 14.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label21.ForeColor = System.Drawing.Color.White
+        Me.Label21.Location = New System.Drawing.Point(-6, 0)
+        Me.Label21.Name = "Label21"
+        Me.Label21.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.Label21.Size = New System.Drawing.Size(1031, 25)
+        Me.Label21.TabIndex = 3
+        Me.Label21.Text = "Submit Ri.Ba."
+        Me.Label21.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        '
+        'RibaEmissione
+        '
+        Me.BackColor = System.Drawing.SystemColors.Control
+        Me.ClientSize = New System.Drawing.Size(1018, 519)
+        Me.Controls.Add(Me.TotaleCapienza)
+        Me.Controls.Add(Me.TotalePortafoglio)
+        Me.Controls.Add(Me.Command4)
+        Me.Controls.Add(Me.Command2)
+        Me.Controls.Add(Me.Command1)
+        Me.Controls.Add(Me.ImportoEmissione)
+        Me.Controls.Add(Me.Data)
+        Me.Controls.Add(Me.Frame2)
+        Me.Controls.Add(Me.DCBItem)
+        Me.Controls.Add(Me.lblLabels4)
+        Me.Controls.Add(Me.lblLabels3)
+        Me.Controls.Add(Me.lblLabels2)
+        Me.Controls.Add(Me.lblLabels0)
+        Me.Controls.Add(Me.lblLabels1)
+        Me.Controls.Add(Me.Label21)
+        Me.Cursor = System.Windows.Forms.Cursors.Default
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
+        Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
+        Me.Location = New System.Drawing.Point(3, 22)
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.Name = "RibaEmissione"
+        Me.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+        Me.Frame2.ResumeLayout(False)
+        CType(Me.DataGrid1, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.DataGrid2, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+#End Region 
+End Class

@@ -1,0 +1,221 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class Scegli_sede
+#Region "Windows Form Designer generated code "
+	<System.Diagnostics.DebuggerNonUserCode()> Public Sub New()
+		MyBase.New()
+		'This call is required by the Windows Form Designer.
+		InitializeComponent()
+	End Sub
+	'Form overrides dispose to clean up the component list.
+	<System.Diagnostics.DebuggerNonUserCode()> Protected Overloads Overrides Sub Dispose(ByVal Disposing As Boolean)
+		If Disposing Then
+			If Not components Is Nothing Then
+				components.Dispose()
+			End If
+		End If
+		MyBase.Dispose(Disposing)
+	End Sub
+	'Required by the Windows Form Designer
+	Private components As System.ComponentModel.IContainer
+	Public ToolTip1 As System.Windows.Forms.ToolTip
+    Public WithEvents Datainizio As System.Windows.Forms.TextBox
+    Public WithEvents Datafine As System.Windows.Forms.TextBox
+    Public WithEvents Command1 As System.Windows.Forms.Button
+    Public WithEvents DCSede As System.Windows.Forms.ComboBox
+    Public WithEvents DatainiziotransEtichetta As System.Windows.Forms.Label
+    Public WithEvents DatafinetransEtichetta As System.Windows.Forms.Label
+    Public WithEvents Label1 As System.Windows.Forms.Label
+    Public WithEvents Frame1 As System.Windows.Forms.GroupBox
+    Public WithEvents Label21 As System.Windows.Forms.Label
+    '**NOTE: The following procedure is required by the Windows Form Designer
+    '**It can be modified using the Windows Form Designer.
+    '**Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(Scegli_sede))
+        Me.ToolTip1 = New System.Windows.Forms.ToolTip(Me.components)
+        Me.Frame1 = New System.Windows.Forms.GroupBox()
+        Me.Command4 = New System.Windows.Forms.Button()
+        Me.Datainizio = New System.Windows.Forms.TextBox()
+        Me.Datafine = New System.Windows.Forms.TextBox()
+        Me.Command1 = New System.Windows.Forms.Button()
+        Me.DCSede = New System.Windows.Forms.ComboBox()
+        Me.DatainiziotransEtichetta = New System.Windows.Forms.Label()
+        Me.DatafinetransEtichetta = New System.Windows.Forms.Label()
+        Me.Label1 = New System.Windows.Forms.Label()
+        Me.Label21 = New System.Windows.Forms.Label()
+        Me.Frame1.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'Frame1
+        '
+        Me.Frame1.BackColor = System.Drawing.SystemColors.Control
+        Me.Frame1.Controls.Add(Me.Command4)
+        Me.Frame1.Controls.Add(Me.Datainizio)
+        Me.Frame1.Controls.Add(Me.Datafine)
+        Me.Frame1.Controls.Add(Me.Command1)
+        Me.Frame1.Controls.Add(Me.DCSede)
+        Me.Frame1.Controls.Add(Me.DatainiziotransEtichetta)
+        Me.Frame1.Controls.Add(Me.DatafinetransEtichetta)
+        Me.Frame1.Controls.Add(Me.Label1)
+        Me.Frame1.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.Frame1.Location = New System.Drawing.Point(8, 39)
+        Me.Frame1.Margin = New System.Windows.Forms.Padding(4)
+        Me.Frame1.Name = "Frame1"
+        Me.Frame1.Padding = New System.Windows.Forms.Padding(0)
+        Me.Frame1.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.Frame1.Size = New System.Drawing.Size(409, 156)
+        Me.Frame1.TabIndex = 2
+        Me.Frame1.TabStop = False
+        '
+        'Command4
+        '
+        Me.Command4.BackColor = System.Drawing.SystemColors.Control
+        Me.Command4.Cursor = System.Windows.Forms.Cursors.Default
+        Me.Command4.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.Command4.Image = CType(resources.GetObject("Command4.Image"), System.Drawing.Image)
+        Me.Command4.Location = New System.Drawing.Point(224, 80)
+        Me.Command4.Margin = New System.Windows.Forms.Padding(4)
+        Me.Command4.Name = "Command4"
+        Me.Command4.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.Command4.Size = New System.Drawing.Size(172, 63)
+        Me.Command4.TabIndex = 10
+        Me.Command4.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+        Me.Command4.UseVisualStyleBackColor = False
+        '
+        'Datainizio
+        '
+        Me.Datainizio.AcceptsReturn = True
+        Me.Datainizio.BackColor = System.Drawing.Color.White
+        Me.Datainizio.Cursor = System.Windows.Forms.Cursors.IBeam
+        Me.Datainizio.ForeColor = System.Drawing.SystemColors.WindowText
+        Me.Datainizio.Location = New System.Drawing.Point(53, 49)
+        Me.Datainizio.Margin = New System.Windows.Forms.Padding(4)
+        Me.Datainizio.MaxLength = 0
+        Me.Datainizio.Name = "Datainizio"
+        Me.Datainizio.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.Datainizio.Size = New System.Drawing.Size(85, 20)
+        Me.Datainizio.TabIndex = 7
+        Me.Datainizio.TabStop = False
+        Me.Datainizio.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
+        '
+        'Datafine
+        '
+        Me.Datafine.AcceptsReturn = True
+        Me.Datafine.BackColor = System.Drawing.Color.White
+        Me.Datafine.Cursor = System.Windows.Forms.Cursors.IBeam
+        Me.Datafine.ForeColor = System.Drawing.SystemColors.WindowText
+        Me.Datafine.Location = New System.Drawing.Point(203, 49)
+        Me.Datafine.Margin = New System.Windows.Forms.Padding(4)
+        Me.Datafine.MaxLength = 0
+        Me.Datafine.Name = "Datafine"
+        Me.Datafine.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.Datafine.Size = New System.Drawing.Size(85, 20)
+        Me.Datafine.TabIndex = 6
+        Me.Datafine.TabStop = False
+        Me.Datafine.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
+        '
+        'Command1
+        '
+        Me.Command1.BackColor = System.Drawing.SystemColors.Control
+        Me.Command1.Cursor = System.Windows.Forms.Cursors.Default
+        Me.Command1.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.Command1.Image = CType(resources.GetObject("Command1.Image"), System.Drawing.Image)
+        Me.Command1.ImageAlign = System.Drawing.ContentAlignment.TopLeft
+        Me.Command1.Location = New System.Drawing.Point(15, 80)
+        Me.Command1.Margin = New System.Windows.Forms.Padding(4)
+        Me.Command1.Name = "Command1"
+        Me.Command1.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.Command1.Size = New System.Drawing.Size(172, 63)
+        Me.Command1.TabIndex = 1
+        Me.Command1.Text = "View Bookkeeping"
+        Me.Command1.TextAlign = System.Drawing.ContentAlignment.BottomRight
+        Me.Command1.UseVisualStyleBackColor = False
+        '
+        'DCSede
+        '
+        Me.DCSede.FormattingEnabled = True
+        Me.DCSede.Location = New System.Drawing.Point(53, 17)
+        Me.DCSede.Margin = New System.Windows.Forms.Padding(4)
+        Me.DCSede.Name = "DCSede"
+        Me.DCSede.Size = New System.Drawing.Size(257, 21)
+        Me.DCSede.TabIndex = 0
+        '
+        'DatainiziotransEtichetta
+        '
+        Me.DatainiziotransEtichetta.AutoSize = True
+        Me.DatainiziotransEtichetta.BackColor = System.Drawing.SystemColors.Control
+        Me.DatainiziotransEtichetta.Cursor = System.Windows.Forms.Cursors.Default
+        Me.DatainiziotransEtichetta.ForeColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(128, Byte), Integer))
+        Me.DatainiziotransEtichetta.Location = New System.Drawing.Point(11, 53)
+        Me.DatainiziotransEtichetta.Margin = New System.Windows.Forms.Padding(4, 0, 4, 0)
+        Me.DatainiziotransEtichetta.Name = "DatainiziotransEtichetta"
+        Me.DatainiziotransEtichetta.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.DatainiziotransEtichetta.Size = New System.Drawing.Size(30, 13)
+        Me.DatainiziotransEtichetta.TabIndex = 9
+        Me.DatainiziotransEtichetta.Text = "From"
+        '
+        'DatafinetransEtichetta
+        '
+        Me.DatafinetransEtichetta.AutoSize = True
+        Me.DatafinetransEtichetta.BackColor = System.Drawing.SystemColors.Control
+        Me.DatafinetransEtichetta.Cursor = System.Windows.Forms.Cursors.Default
+        Me.DatafinetransEtichetta.ForeColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(128, Byte), Integer))
+        Me.DatafinetransEtichetta.Location = New System.Drawing.Point(160, 53)
+        Me.DatafinetransEtichetta.Margin = New System.Windows.Forms.Padding(4, 0, 4, 0)
+        Me.DatafinetransEtichetta.Name = "DatafinetransEtichetta"
+        Me.DatafinetransEtichetta.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.DatafinetransEtichetta.Size = New System.Drawing.Size(20, 13)
+        Me.DatafinetransEtichetta.TabIndex = 8
+        Me.DatafinetransEtichetta.Text = "To"
+        '
+        'Label1
+        '
+        Me.Label1.BackColor = System.Drawing.SystemColors.Control
+        Me.Label1.Cursor = System.Windows.Forms.Cursors.Default
+        Me.Label1.ForeColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(128, Byte), Integer))
+        Me.Label1.Location = New System.Drawing.Point(11, 20)
+        Me.Label1.Margin = New System.Windows.Forms.Padding(4, 0, 4, 0)
+        Me.Label1.Name = "Label1"
+        Me.Label1.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.Label1.Size = New System.Drawing.Size(119, 21)
+        Me.Label1.TabIndex = 5
+        Me.Label1.Text = "Branch"
+        '
+        'Label21
+        '
+        Me.Label21.BackColor = System.Drawing.Color.FromArgb(CType(CType(128, Byte), Integer), CType(CType(128, Byte), Integer), CType(CType(255, Byte), Integer))
+        Me.Label21.Cursor = System.Windows.Forms.Cursors.Default
+        Me.Label21.Font = New System.Drawing.Font("Arial", 14.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label21.ForeColor = System.Drawing.Color.White
+        Me.Label21.Location = New System.Drawing.Point(-182, 0)
+        Me.Label21.Margin = New System.Windows.Forms.Padding(4, 0, 4, 0)
+        Me.Label21.Name = "Label21"
+        Me.Label21.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.Label21.Size = New System.Drawing.Size(791, 31)
+        Me.Label21.TabIndex = 3
+        Me.Label21.Text = "Select Branch"
+        Me.Label21.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        '
+        'Scegli_sede
+        '
+        Me.BackColor = System.Drawing.SystemColors.Control
+        Me.ClientSize = New System.Drawing.Size(427, 202)
+        Me.Controls.Add(Me.Frame1)
+        Me.Controls.Add(Me.Label21)
+        Me.Cursor = System.Windows.Forms.Cursors.Default
+        Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
+        Me.Location = New System.Drawing.Point(4, 23)
+        Me.Margin = New System.Windows.Forms.Padding(4)
+        Me.MaximizeBox = False
+        Me.Name = "Scegli_sede"
+        Me.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+        Me.Frame1.ResumeLayout(False)
+        Me.Frame1.PerformLayout()
+        Me.ResumeLayout(False)
+
+    End Sub
+    Public WithEvents Command4 As System.Windows.Forms.Button
+#End Region
+End Class

@@ -1,0 +1,802 @@
+Partial Friend Class TransfersHQCambiaValutaIE
+	Inherits System.Windows.Forms.Form
+#Region "Windows Form Designer generated code "
+	<System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+		Me.components = New System.ComponentModel.Container()
+		Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(TransfersHQCambiaValutaIE))
+		Me.ToolTip1 = New System.Windows.Forms.ToolTip(components)
+		Me.NetTransferred = New System.Windows.Forms.TextBox
+		Me.CambiatiInforEuro = New System.Windows.Forms.TextBox
+		Me.ComboLingua = New System.Windows.Forms.ComboBox
+		Me.Check1 = New System.Windows.Forms.CheckBox
+		Me.Descrizione = New System.Windows.Forms.TextBox
+		Me.Combo4 = New System.Windows.Forms.ComboBox
+		Me.Combo7 = New System.Windows.Forms.ComboBox
+		Me.Iddate = New System.Windows.Forms.TextBox
+		Me.Frame5 = New System.Windows.Forms.GroupBox
+		Me.Lifo = New System.Windows.Forms.TextBox
+		Me.AmountInCurrency = New System.Windows.Forms.TextBox
+		Me.ExchangeRate = New System.Windows.Forms.TextBox
+		Me.DataCombo1 = New System.Windows.Forms.ComboBox
+		Me.Label9 = New System.Windows.Forms.Label
+		Me.Label6 = New System.Windows.Forms.Label
+		Me.Label4 = New System.Windows.Forms.Label
+		Me.Label12 = New System.Windows.Forms.Label
+		Me.Label8 = New System.Windows.Forms.Label
+		Me.Frame4 = New System.Windows.Forms.GroupBox
+		Me.NumeroTransazioneGcC = New System.Windows.Forms.TextBox
+		Me.NumeroTransazioneGcS = New System.Windows.Forms.TextBox
+		Me.Numerotransazione_DC = New System.Windows.Forms.TextBox
+		Me.Command4 = New System.Windows.Forms.Button
+		Me.Command1 = New System.Windows.Forms.Button
+		Me.Numerotransazione_S = New System.Windows.Forms.TextBox
+		Me.Numerotransazione_C = New System.Windows.Forms.TextBox
+		Me.Label26 = New System.Windows.Forms.Label
+		Me.ComboSedeAmm = New System.Windows.Forms.ComboBox
+		Me.ComboSede = New System.Windows.Forms.ComboBox
+		Me.DcProgetto = New System.Windows.Forms.ComboBox
+		Me.Frame7 = New System.Windows.Forms.GroupBox
+		Me.ExchangeRate_C = New System.Windows.Forms.TextBox
+		Me.DiffCambioCambiati = New System.Windows.Forms.TextBox
+		Me.received = New System.Windows.Forms.TextBox
+		Me.grossbirr = New System.Windows.Forms.TextBox
+		Me.Bankcharges = New System.Windows.Forms.TextBox
+		Me.DataCombo2 = New System.Windows.Forms.ComboBox
+		Me.ComboSedeAmm1 = New System.Windows.Forms.ComboBox
+		Me.ComboSede1 = New System.Windows.Forms.ComboBox
+		Me.DcProgetto1 = New System.Windows.Forms.ComboBox
+		Me.DcBanca2 = New System.Windows.Forms.ComboBox
+		Me.DcDCambio = New System.Windows.Forms.ComboBox
+		Me.DcSpese = New System.Windows.Forms.ComboBox
+		Me.Label19 = New System.Windows.Forms.Label
+		Me.Label16 = New System.Windows.Forms.Label
+		Me.Label3 = New System.Windows.Forms.Label
+		Me.Label11 = New System.Windows.Forms.Label
+		Me.Label20 = New System.Windows.Forms.Label
+		Me.Label23 = New System.Windows.Forms.Label
+		Me.Label24 = New System.Windows.Forms.Label
+		Me.Label25 = New System.Windows.Forms.Label
+		Me.Label31 = New System.Windows.Forms.Label
+		Me.Label32 = New System.Windows.Forms.Label
+		Me.Label18 = New System.Windows.Forms.Label
+		Me.Label17 = New System.Windows.Forms.Label
+		Me.Label30 = New System.Windows.Forms.Label
+		Me.DCBanca1 = New System.Windows.Forms.ComboBox
+		Me.Label7 = New System.Windows.Forms.Label
+		Me.Label5 = New System.Windows.Forms.Label
+		Me.Label14 = New System.Windows.Forms.Label
+		Me.Label13 = New System.Windows.Forms.Label
+		Me.Label1 = New System.Windows.Forms.Label
+		Me.Label2 = New System.Windows.Forms.Label
+		Me.Label22 = New System.Windows.Forms.Label
+		Me.Label10 = New System.Windows.Forms.Label
+		Me.Label21 = New System.Windows.Forms.Label
+		Me.Frame5.SuspendLayout()
+		Me.Frame4.SuspendLayout()
+		Me.Frame7.SuspendLayout()
+		Me.SuspendLayout()
+		Me.NetTransferred.AcceptsReturn = True
+		Me.NetTransferred.BackColor = System.Drawing.Color.White
+		Me.NetTransferred.Cursor = System.Windows.Forms.Cursors.IBeam
+		Me.NetTransferred.ForeColor = System.Drawing.SystemColors.WindowText
+		Me.NetTransferred.Location = New System.Drawing.Point(173, 48)
+		Me.NetTransferred.MaxLength = 0
+		Me.NetTransferred.Name = "NetTransferred"
+		Me.NetTransferred.ReadOnly = True
+		Me.NetTransferred.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.NetTransferred.Size = New System.Drawing.Size(89, 20)
+		Me.NetTransferred.TabIndex = 2
+		Me.NetTransferred.TabStop = False
+		Me.NetTransferred.Text = "0,00"
+		Me.NetTransferred.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+		Me.ToolTip1.SetToolTip(Me.NetTransferred, "F10 to apply InforEuro")
+		Me.CambiatiInforEuro.AcceptsReturn = True
+		Me.CambiatiInforEuro.BackColor = System.Drawing.Color.FromArgb(255, 255, 192)
+		Me.CambiatiInforEuro.Cursor = System.Windows.Forms.Cursors.IBeam
+		Me.CambiatiInforEuro.ForeColor = System.Drawing.SystemColors.WindowText
+		Me.CambiatiInforEuro.Location = New System.Drawing.Point(226, 102)
+		Me.CambiatiInforEuro.MaxLength = 0
+		Me.CambiatiInforEuro.Name = "CambiatiInforEuro"
+		Me.CambiatiInforEuro.ReadOnly = True
+		Me.CambiatiInforEuro.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.CambiatiInforEuro.Size = New System.Drawing.Size(89, 20)
+		Me.CambiatiInforEuro.TabIndex = 13
+		Me.CambiatiInforEuro.TabStop = False
+		Me.CambiatiInforEuro.Text = "0,00"
+		Me.CambiatiInforEuro.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+		Me.ToolTip1.SetToolTip(Me.CambiatiInforEuro, "F10 to apply InforEuro !!!!!")
+		Me.ComboLingua.BackColor = System.Drawing.SystemColors.Window
+		Me.ComboLingua.Cursor = System.Windows.Forms.Cursors.Default
+		Me.ComboLingua.ForeColor = System.Drawing.SystemColors.WindowText
+		Me.ComboLingua.Location = New System.Drawing.Point(0, 2)
+		Me.ComboLingua.Name = "ComboLingua"
+		Me.ComboLingua.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.ComboLingua.Size = New System.Drawing.Size(41, 21)
+		Me.ComboLingua.TabIndex = 67
+		Me.ComboLingua.Text = "IT"
+		Me.Check1.BackColor = System.Drawing.SystemColors.Control
+		Me.Check1.Checked = True
+		Me.Check1.CheckState = System.Windows.Forms.CheckState.Checked
+		Me.Check1.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Check1.ForeColor = System.Drawing.SystemColors.ControlText
+		Me.Check1.Location = New System.Drawing.Point(231, 47)
+		Me.Check1.Name = "Check1"
+		Me.Check1.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Check1.Size = New System.Drawing.Size(17, 17)
+		Me.Check1.TabIndex = 63
+		Me.Check1.UseVisualStyleBackColor = False
+		Me.Descrizione.AcceptsReturn = True
+		Me.Descrizione.BackColor = System.Drawing.SystemColors.Window
+		Me.Descrizione.Cursor = System.Windows.Forms.Cursors.IBeam
+		Me.Descrizione.ForeColor = System.Drawing.SystemColors.WindowText
+		Me.Descrizione.Location = New System.Drawing.Point(95, 182)
+		Me.Descrizione.MaxLength = 60
+		Me.Descrizione.Name = "Descrizione"
+		Me.Descrizione.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Descrizione.Size = New System.Drawing.Size(313, 20)
+		Me.Descrizione.TabIndex = 6
+		Me.Descrizione.Text = "Change of currency"
+		Me.Combo4.BackColor = System.Drawing.Color.FromArgb(255, 255, 192)
+		Me.Combo4.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Combo4.ForeColor = System.Drawing.SystemColors.WindowText
+		Me.Combo4.Location = New System.Drawing.Point(411, 182)
+		Me.Combo4.Name = "Combo4"
+		Me.Combo4.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Combo4.Size = New System.Drawing.Size(312, 21)
+		Me.Combo4.TabIndex = 60
+		Me.Combo4.TabStop = False
+		Me.Combo4.Text = "Select"
+		Me.Combo4.Visible = False
+		Me.Combo7.BackColor = System.Drawing.Color.FromArgb(255, 255, 192)
+		Me.Combo7.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Combo7.ForeColor = System.Drawing.SystemColors.WindowText
+		Me.Combo7.Location = New System.Drawing.Point(95, 209)
+		Me.Combo7.Name = "Combo7"
+		Me.Combo7.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Combo7.Size = New System.Drawing.Size(481, 21)
+		Me.Combo7.TabIndex = 59
+		Me.Combo7.TabStop = False
+		Me.Combo7.Text = "Select"
+		Me.Combo7.Visible = False
+		Me.Iddate.AcceptsReturn = True
+		Me.Iddate.BackColor = System.Drawing.SystemColors.Window
+		Me.Iddate.Cursor = System.Windows.Forms.Cursors.IBeam
+		Me.Iddate.ForeColor = System.Drawing.SystemColors.WindowText
+		Me.Iddate.Location = New System.Drawing.Point(57, 45)
+		Me.Iddate.MaxLength = 0
+		Me.Iddate.Name = "Iddate"
+		Me.Iddate.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Iddate.Size = New System.Drawing.Size(73, 20)
+		Me.Iddate.TabIndex = 0
+		Me.Frame5.BackColor = System.Drawing.SystemColors.Control
+		Me.Frame5.Controls.Add(Me.Lifo)
+		Me.Frame5.Controls.Add(Me.NetTransferred)
+		Me.Frame5.Controls.Add(Me.AmountInCurrency)
+		Me.Frame5.Controls.Add(Me.ExchangeRate)
+		Me.Frame5.Controls.Add(Me.DataCombo1)
+		Me.Frame5.Controls.Add(Me.Label9)
+		Me.Frame5.Controls.Add(Me.Label6)
+		Me.Frame5.Controls.Add(Me.Label4)
+		Me.Frame5.Controls.Add(Me.Label12)
+		Me.Frame5.Controls.Add(Me.Label8)
+		Me.Frame5.ForeColor = System.Drawing.Color.FromArgb(0, 0, 128)
+		Me.Frame5.Location = New System.Drawing.Point(282, 71)
+		Me.Frame5.Name = "Frame5"
+		Me.Frame5.Padding = New System.Windows.Forms.Padding(0)
+		Me.Frame5.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Frame5.Size = New System.Drawing.Size(440, 80)
+		Me.Frame5.TabIndex = 4
+		Me.Frame5.TabStop = False
+		Me.Frame5.Text = "Change"
+		Me.Lifo.AcceptsReturn = True
+		Me.Lifo.BackColor = System.Drawing.Color.FromArgb(255, 255, 192)
+		Me.Lifo.Cursor = System.Windows.Forms.Cursors.IBeam
+		Me.Lifo.ForeColor = System.Drawing.SystemColors.WindowText
+		Me.Lifo.Location = New System.Drawing.Point(343, 48)
+		Me.Lifo.MaxLength = 0
+		Me.Lifo.Name = "Lifo"
+		Me.Lifo.ReadOnly = True
+		Me.Lifo.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Lifo.Size = New System.Drawing.Size(89, 20)
+		Me.Lifo.TabIndex = 65
+		Me.Lifo.TabStop = False
+		Me.Lifo.Text = "0,00"
+		Me.Lifo.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+		Me.AmountInCurrency.AcceptsReturn = True
+		Me.AmountInCurrency.BackColor = System.Drawing.Color.White
+		Me.AmountInCurrency.Cursor = System.Windows.Forms.Cursors.IBeam
+		Me.AmountInCurrency.ForeColor = System.Drawing.SystemColors.WindowText
+		Me.AmountInCurrency.Location = New System.Drawing.Point(76, 48)
+		Me.AmountInCurrency.MaxLength = 0
+		Me.AmountInCurrency.Name = "AmountInCurrency"
+		Me.AmountInCurrency.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.AmountInCurrency.Size = New System.Drawing.Size(97, 20)
+		Me.AmountInCurrency.TabIndex = 1
+		Me.AmountInCurrency.TabStop = False
+		Me.AmountInCurrency.Text = "0,00"
+		Me.AmountInCurrency.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+		Me.ExchangeRate.AcceptsReturn = True
+		Me.ExchangeRate.BackColor = System.Drawing.Color.FromArgb(255, 255, 192)
+		Me.ExchangeRate.Cursor = System.Windows.Forms.Cursors.IBeam
+		Me.ExchangeRate.ForeColor = System.Drawing.SystemColors.WindowText
+		Me.ExchangeRate.Location = New System.Drawing.Point(262, 48)
+		Me.ExchangeRate.MaxLength = 0
+		Me.ExchangeRate.Name = "ExchangeRate"
+		Me.ExchangeRate.ReadOnly = True
+		Me.ExchangeRate.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.ExchangeRate.Size = New System.Drawing.Size(81, 20)
+		Me.ExchangeRate.TabIndex = 40
+		Me.ExchangeRate.TabStop = False
+		Me.ExchangeRate.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+		Me.DataCombo1.FormattingEnabled = True
+		Me.DataCombo1.Location = New System.Drawing.Point(11, 48)
+		Me.DataCombo1.Name = "DataCombo1"
+		Me.DataCombo1.Size = New System.Drawing.Size(65, 21)
+		Me.DataCombo1.TabIndex = 0
+		Me.Label9.BackColor = System.Drawing.SystemColors.Control
+		Me.Label9.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Label9.ForeColor = System.Drawing.Color.FromArgb(0, 0, 128)
+		Me.Label9.Location = New System.Drawing.Point(343, 8)
+		Me.Label9.Name = "Label9"
+		Me.Label9.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Label9.Size = New System.Drawing.Size(89, 37)
+		Me.Label9.TabIndex = 66
+		Me.Label9.Text = "Contra Value LiFo  in Euro"
+		Me.Label9.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+		Me.Label6.BackColor = System.Drawing.SystemColors.Control
+		Me.Label6.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Label6.ForeColor = System.Drawing.Color.FromArgb(0, 0, 128)
+		Me.Label6.Location = New System.Drawing.Point(76, 8)
+		Me.Label6.Name = "Label6"
+		Me.Label6.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Label6.Size = New System.Drawing.Size(97, 37)
+		Me.Label6.TabIndex = 44
+		Me.Label6.Text = "Amount in Currency"
+		Me.Label6.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+		Me.Label4.BackColor = System.Drawing.SystemColors.Control
+		Me.Label4.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Label4.ForeColor = System.Drawing.Color.FromArgb(0, 0, 128)
+		Me.Label4.Location = New System.Drawing.Point(11, 28)
+		Me.Label4.Name = "Label4"
+		Me.Label4.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Label4.Size = New System.Drawing.Size(65, 17)
+		Me.Label4.TabIndex = 43
+		Me.Label4.Text = "Currency"
+		Me.Label4.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+		Me.Label12.BackColor = System.Drawing.SystemColors.Control
+		Me.Label12.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Label12.ForeColor = System.Drawing.Color.FromArgb(0, 0, 128)
+		Me.Label12.Location = New System.Drawing.Point(262, 8)
+		Me.Label12.Name = "Label12"
+		Me.Label12.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Label12.Size = New System.Drawing.Size(81, 37)
+		Me.Label12.TabIndex = 42
+		Me.Label12.Text = "Exchange Rate"
+		Me.Label12.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+		Me.Label8.BackColor = System.Drawing.SystemColors.Control
+		Me.Label8.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Label8.ForeColor = System.Drawing.Color.FromArgb(0, 0, 128)
+		Me.Label8.Location = New System.Drawing.Point(173, 8)
+		Me.Label8.Name = "Label8"
+		Me.Label8.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Label8.Size = New System.Drawing.Size(89, 37)
+		Me.Label8.TabIndex = 41
+		Me.Label8.Text = "Contra Value in Euro "
+		Me.Label8.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+		Me.Frame4.BackColor = System.Drawing.SystemColors.Control
+		Me.Frame4.Controls.Add(Me.NumeroTransazioneGcC)
+		Me.Frame4.Controls.Add(Me.NumeroTransazioneGcS)
+		Me.Frame4.Controls.Add(Me.Numerotransazione_DC)
+		Me.Frame4.Controls.Add(Me.Command4)
+		Me.Frame4.Controls.Add(Me.Command1)
+		Me.Frame4.Controls.Add(Me.Numerotransazione_S)
+		Me.Frame4.Controls.Add(Me.Numerotransazione_C)
+		Me.Frame4.Controls.Add(Me.Label26)
+		Me.Frame4.ForeColor = System.Drawing.SystemColors.ControlText
+		Me.Frame4.Location = New System.Drawing.Point(2, 462)
+		Me.Frame4.Name = "Frame4"
+		Me.Frame4.Padding = New System.Windows.Forms.Padding(0)
+		Me.Frame4.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Frame4.Size = New System.Drawing.Size(721, 81)
+		Me.Frame4.TabIndex = 23
+		Me.Frame4.TabStop = False
+		Me.NumeroTransazioneGcC.AcceptsReturn = True
+		Me.NumeroTransazioneGcC.BackColor = System.Drawing.Color.FromArgb(255, 255, 192)
+		Me.NumeroTransazioneGcC.Cursor = System.Windows.Forms.Cursors.IBeam
+		Me.NumeroTransazioneGcC.ForeColor = System.Drawing.SystemColors.WindowText
+		Me.NumeroTransazioneGcC.Location = New System.Drawing.Point(280, 34)
+		Me.NumeroTransazioneGcC.MaxLength = 0
+		Me.NumeroTransazioneGcC.Name = "NumeroTransazioneGcC"
+		Me.NumeroTransazioneGcC.ReadOnly = True
+		Me.NumeroTransazioneGcC.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.NumeroTransazioneGcC.Size = New System.Drawing.Size(65, 20)
+		Me.NumeroTransazioneGcC.TabIndex = 57
+		Me.NumeroTransazioneGcC.TabStop = False
+		Me.NumeroTransazioneGcS.AcceptsReturn = True
+		Me.NumeroTransazioneGcS.BackColor = System.Drawing.Color.FromArgb(255, 255, 192)
+		Me.NumeroTransazioneGcS.Cursor = System.Windows.Forms.Cursors.IBeam
+		Me.NumeroTransazioneGcS.ForeColor = System.Drawing.SystemColors.WindowText
+		Me.NumeroTransazioneGcS.Location = New System.Drawing.Point(352, 34)
+		Me.NumeroTransazioneGcS.MaxLength = 0
+		Me.NumeroTransazioneGcS.Name = "NumeroTransazioneGcS"
+		Me.NumeroTransazioneGcS.ReadOnly = True
+		Me.NumeroTransazioneGcS.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.NumeroTransazioneGcS.Size = New System.Drawing.Size(65, 20)
+		Me.NumeroTransazioneGcS.TabIndex = 56
+		Me.NumeroTransazioneGcS.TabStop = False
+		Me.Numerotransazione_DC.AcceptsReturn = True
+		Me.Numerotransazione_DC.BackColor = System.Drawing.Color.FromArgb(255, 255, 192)
+		Me.Numerotransazione_DC.Cursor = System.Windows.Forms.Cursors.IBeam
+		Me.Numerotransazione_DC.ForeColor = System.Drawing.SystemColors.WindowText
+		Me.Numerotransazione_DC.Location = New System.Drawing.Point(208, 34)
+		Me.Numerotransazione_DC.MaxLength = 0
+		Me.Numerotransazione_DC.Name = "Numerotransazione_DC"
+		Me.Numerotransazione_DC.ReadOnly = True
+		Me.Numerotransazione_DC.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Numerotransazione_DC.Size = New System.Drawing.Size(65, 20)
+		Me.Numerotransazione_DC.TabIndex = 55
+		Me.Numerotransazione_DC.TabStop = False
+		Me.Command4.BackColor = System.Drawing.SystemColors.Control
+		Me.Command4.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Command4.ForeColor = System.Drawing.SystemColors.ControlText
+		Me.Command4.Image = CType(resources.GetObject("Command4.Image"), System.Drawing.Image)
+		Me.Command4.Location = New System.Drawing.Point(576, 16)
+		Me.Command4.Name = "Command4"
+		Me.Command4.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Command4.Size = New System.Drawing.Size(137, 57)
+		Me.Command4.TabIndex = 26
+		Me.Command4.TextAlign = System.Drawing.ContentAlignment.BottomRight
+		Me.Command4.UseVisualStyleBackColor = False
+		Me.Command1.BackColor = System.Drawing.SystemColors.Control
+		Me.Command1.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Command1.Enabled = False
+		Me.Command1.ForeColor = System.Drawing.SystemColors.ControlText
+		Me.Command1.Image = CType(resources.GetObject("Command1.Image"), System.Drawing.Image)
+		Me.Command1.Location = New System.Drawing.Point(432, 16)
+		Me.Command1.Name = "Command1"
+		Me.Command1.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Command1.Size = New System.Drawing.Size(137, 57)
+		Me.Command1.TabIndex = 0
+		Me.Command1.TextAlign = System.Drawing.ContentAlignment.BottomRight
+		Me.Command1.UseVisualStyleBackColor = False
+		Me.Numerotransazione_S.AcceptsReturn = True
+		Me.Numerotransazione_S.BackColor = System.Drawing.Color.FromArgb(255, 255, 192)
+		Me.Numerotransazione_S.Cursor = System.Windows.Forms.Cursors.IBeam
+		Me.Numerotransazione_S.ForeColor = System.Drawing.SystemColors.WindowText
+		Me.Numerotransazione_S.Location = New System.Drawing.Point(64, 34)
+		Me.Numerotransazione_S.MaxLength = 0
+		Me.Numerotransazione_S.Name = "Numerotransazione_S"
+		Me.Numerotransazione_S.ReadOnly = True
+		Me.Numerotransazione_S.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Numerotransazione_S.Size = New System.Drawing.Size(65, 20)
+		Me.Numerotransazione_S.TabIndex = 25
+		Me.Numerotransazione_S.TabStop = False
+		Me.Numerotransazione_C.AcceptsReturn = True
+		Me.Numerotransazione_C.BackColor = System.Drawing.Color.FromArgb(255, 255, 192)
+		Me.Numerotransazione_C.Cursor = System.Windows.Forms.Cursors.IBeam
+		Me.Numerotransazione_C.ForeColor = System.Drawing.SystemColors.WindowText
+		Me.Numerotransazione_C.Location = New System.Drawing.Point(136, 34)
+		Me.Numerotransazione_C.MaxLength = 0
+		Me.Numerotransazione_C.Name = "Numerotransazione_C"
+		Me.Numerotransazione_C.ReadOnly = True
+		Me.Numerotransazione_C.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Numerotransazione_C.Size = New System.Drawing.Size(65, 20)
+		Me.Numerotransazione_C.TabIndex = 24
+		Me.Numerotransazione_C.TabStop = False
+		Me.Label26.BackColor = System.Drawing.SystemColors.Control
+		Me.Label26.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Label26.ForeColor = System.Drawing.Color.FromArgb(0, 0, 128)
+		Me.Label26.Location = New System.Drawing.Point(8, 37)
+		Me.Label26.Name = "Label26"
+		Me.Label26.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Label26.Size = New System.Drawing.Size(49, 15)
+		Me.Label26.TabIndex = 27
+		Me.Label26.Text = "Rkd Nr."
+		Me.ComboSedeAmm.FormattingEnabled = True
+		Me.ComboSedeAmm.Location = New System.Drawing.Point(57, 120)
+		Me.ComboSedeAmm.Name = "ComboSedeAmm"
+		Me.ComboSedeAmm.Size = New System.Drawing.Size(217, 21)
+		Me.ComboSedeAmm.TabIndex = 3
+		Me.ComboSede.FormattingEnabled = True
+		Me.ComboSede.Location = New System.Drawing.Point(57, 79)
+		Me.ComboSede.Name = "ComboSede"
+		Me.ComboSede.Size = New System.Drawing.Size(217, 21)
+		Me.ComboSede.TabIndex = 2
+		Me.DcProgetto.FormattingEnabled = True
+		Me.DcProgetto.Location = New System.Drawing.Point(321, 45)
+		Me.DcProgetto.Name = "DcProgetto"
+		Me.DcProgetto.Size = New System.Drawing.Size(401, 21)
+		Me.DcProgetto.TabIndex = 1
+		Me.Frame7.BackColor = System.Drawing.Color.FromArgb(64, 64, 64)
+		Me.Frame7.Controls.Add(Me.ExchangeRate_C)
+		Me.Frame7.Controls.Add(Me.CambiatiInforEuro)
+		Me.Frame7.Controls.Add(Me.DiffCambioCambiati)
+		Me.Frame7.Controls.Add(Me.received)
+		Me.Frame7.Controls.Add(Me.grossbirr)
+		Me.Frame7.Controls.Add(Me.Bankcharges)
+		Me.Frame7.Controls.Add(Me.DataCombo2)
+		Me.Frame7.Controls.Add(Me.ComboSedeAmm1)
+		Me.Frame7.Controls.Add(Me.ComboSede1)
+		Me.Frame7.Controls.Add(Me.DcProgetto1)
+		Me.Frame7.Controls.Add(Me.DcBanca2)
+		Me.Frame7.Controls.Add(Me.DcDCambio)
+		Me.Frame7.Controls.Add(Me.DcSpese)
+		Me.Frame7.Controls.Add(Me.Label19)
+		Me.Frame7.Controls.Add(Me.Label16)
+		Me.Frame7.Controls.Add(Me.Label3)
+		Me.Frame7.Controls.Add(Me.Label11)
+		Me.Frame7.Controls.Add(Me.Label20)
+		Me.Frame7.Controls.Add(Me.Label23)
+		Me.Frame7.Controls.Add(Me.Label24)
+		Me.Frame7.Controls.Add(Me.Label25)
+		Me.Frame7.Controls.Add(Me.Label31)
+		Me.Frame7.Controls.Add(Me.Label32)
+		Me.Frame7.Controls.Add(Me.Label18)
+		Me.Frame7.Controls.Add(Me.Label17)
+		Me.Frame7.Controls.Add(Me.Label30)
+		Me.Frame7.ForeColor = System.Drawing.Color.White
+		Me.Frame7.Location = New System.Drawing.Point(3, 239)
+		Me.Frame7.Name = "Frame7"
+		Me.Frame7.Padding = New System.Windows.Forms.Padding(0)
+		Me.Frame7.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Frame7.Size = New System.Drawing.Size(719, 221)
+		Me.Frame7.TabIndex = 7
+		Me.Frame7.TabStop = False
+		Me.Frame7.Text = "Currency received"
+		Me.ExchangeRate_C.AcceptsReturn = True
+		Me.ExchangeRate_C.BackColor = System.Drawing.Color.FromArgb(255, 255, 192)
+		Me.ExchangeRate_C.Cursor = System.Windows.Forms.Cursors.IBeam
+		Me.ExchangeRate_C.ForeColor = System.Drawing.SystemColors.WindowText
+		Me.ExchangeRate_C.Location = New System.Drawing.Point(598, 102)
+		Me.ExchangeRate_C.MaxLength = 0
+		Me.ExchangeRate_C.Name = "ExchangeRate_C"
+		Me.ExchangeRate_C.ReadOnly = True
+		Me.ExchangeRate_C.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.ExchangeRate_C.Size = New System.Drawing.Size(89, 20)
+		Me.ExchangeRate_C.TabIndex = 53
+		Me.ExchangeRate_C.TabStop = False
+		Me.ExchangeRate_C.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+		Me.DiffCambioCambiati.AcceptsReturn = True
+		Me.DiffCambioCambiati.BackColor = System.Drawing.Color.FromArgb(255, 255, 192)
+		Me.DiffCambioCambiati.Cursor = System.Windows.Forms.Cursors.IBeam
+		Me.DiffCambioCambiati.ForeColor = System.Drawing.SystemColors.WindowText
+		Me.DiffCambioCambiati.Location = New System.Drawing.Point(315, 102)
+		Me.DiffCambioCambiati.MaxLength = 0
+		Me.DiffCambioCambiati.Name = "DiffCambioCambiati"
+		Me.DiffCambioCambiati.ReadOnly = True
+		Me.DiffCambioCambiati.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.DiffCambioCambiati.Size = New System.Drawing.Size(89, 20)
+		Me.DiffCambioCambiati.TabIndex = 14
+		Me.DiffCambioCambiati.TabStop = False
+		Me.DiffCambioCambiati.Text = "0,00"
+		Me.DiffCambioCambiati.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+		Me.received.AcceptsReturn = True
+		Me.received.BackColor = System.Drawing.SystemColors.Window
+		Me.received.Cursor = System.Windows.Forms.Cursors.IBeam
+		Me.received.ForeColor = System.Drawing.SystemColors.WindowText
+		Me.received.Location = New System.Drawing.Point(501, 102)
+		Me.received.MaxLength = 0
+		Me.received.Name = "received"
+		Me.received.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.received.Size = New System.Drawing.Size(97, 20)
+		Me.received.TabIndex = 6
+		Me.received.TabStop = False
+		Me.received.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+		Me.grossbirr.AcceptsReturn = True
+		Me.grossbirr.BackColor = System.Drawing.SystemColors.Window
+		Me.grossbirr.Cursor = System.Windows.Forms.Cursors.IBeam
+		Me.grossbirr.ForeColor = System.Drawing.SystemColors.WindowText
+		Me.grossbirr.Location = New System.Drawing.Point(129, 102)
+		Me.grossbirr.MaxLength = 0
+		Me.grossbirr.Name = "grossbirr"
+		Me.grossbirr.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.grossbirr.Size = New System.Drawing.Size(97, 20)
+		Me.grossbirr.TabIndex = 4
+		Me.grossbirr.TabStop = False
+		Me.grossbirr.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+		Me.Bankcharges.AcceptsReturn = True
+		Me.Bankcharges.BackColor = System.Drawing.SystemColors.Window
+		Me.Bankcharges.Cursor = System.Windows.Forms.Cursors.IBeam
+		Me.Bankcharges.ForeColor = System.Drawing.SystemColors.WindowText
+		Me.Bankcharges.Location = New System.Drawing.Point(404, 102)
+		Me.Bankcharges.MaxLength = 0
+		Me.Bankcharges.Name = "Bankcharges"
+		Me.Bankcharges.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Bankcharges.Size = New System.Drawing.Size(97, 20)
+		Me.Bankcharges.TabIndex = 5
+		Me.Bankcharges.TabStop = False
+		Me.Bankcharges.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+		Me.DataCombo2.FormattingEnabled = True
+		Me.DataCombo2.Location = New System.Drawing.Point(56, 102)
+		Me.DataCombo2.Name = "DataCombo2"
+		Me.DataCombo2.Size = New System.Drawing.Size(73, 21)
+		Me.DataCombo2.TabIndex = 3
+		Me.ComboSedeAmm1.FormattingEnabled = True
+		Me.ComboSedeAmm1.Location = New System.Drawing.Point(417, 45)
+		Me.ComboSedeAmm1.Name = "ComboSedeAmm1"
+		Me.ComboSedeAmm1.Size = New System.Drawing.Size(200, 21)
+		Me.ComboSedeAmm1.TabIndex = 2
+		Me.ComboSede1.FormattingEnabled = True
+		Me.ComboSede1.Location = New System.Drawing.Point(128, 45)
+		Me.ComboSede1.Name = "ComboSede1"
+		Me.ComboSede1.Size = New System.Drawing.Size(200, 21)
+		Me.ComboSede1.TabIndex = 1
+		Me.DcProgetto1.FormattingEnabled = True
+		Me.DcProgetto1.Location = New System.Drawing.Point(128, 16)
+		Me.DcProgetto1.Name = "DcProgetto1"
+		Me.DcProgetto1.Size = New System.Drawing.Size(345, 21)
+		Me.DcProgetto1.TabIndex = 0
+		Me.DcBanca2.FormattingEnabled = True
+		Me.DcBanca2.Location = New System.Drawing.Point(128, 130)
+		Me.DcBanca2.Name = "DcBanca2"
+		Me.DcBanca2.Size = New System.Drawing.Size(369, 21)
+		Me.DcBanca2.TabIndex = 7
+		Me.DcDCambio.FormattingEnabled = True
+		Me.DcDCambio.Location = New System.Drawing.Point(128, 178)
+		Me.DcDCambio.Name = "DcDCambio"
+		Me.DcDCambio.Size = New System.Drawing.Size(369, 21)
+		Me.DcDCambio.TabIndex = 9
+		Me.DcSpese.FormattingEnabled = True
+		Me.DcSpese.Location = New System.Drawing.Point(128, 154)
+		Me.DcSpese.Name = "DcSpese"
+		Me.DcSpese.Size = New System.Drawing.Size(369, 21)
+		Me.DcSpese.TabIndex = 8
+		Me.Label19.BackColor = System.Drawing.Color.FromArgb(64, 64, 64)
+		Me.Label19.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Label19.ForeColor = System.Drawing.Color.White
+		Me.Label19.Location = New System.Drawing.Point(598, 83)
+		Me.Label19.Name = "Label19"
+		Me.Label19.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Label19.Size = New System.Drawing.Size(89, 17)
+		Me.Label19.TabIndex = 54
+		Me.Label19.Text = "Exchange Rate"
+		Me.Label19.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+		Me.Label16.BackColor = System.Drawing.Color.FromArgb(64, 64, 64)
+		Me.Label16.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Label16.ForeColor = System.Drawing.Color.White
+		Me.Label16.Location = New System.Drawing.Point(8, 19)
+		Me.Label16.Name = "Label16"
+		Me.Label16.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Label16.Size = New System.Drawing.Size(113, 15)
+		Me.Label16.TabIndex = 52
+		Me.Label16.Text = "Project"
+		Me.Label3.BackColor = System.Drawing.Color.FromArgb(64, 64, 64)
+		Me.Label3.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Label3.ForeColor = System.Drawing.Color.White
+		Me.Label3.Location = New System.Drawing.Point(8, 48)
+		Me.Label3.Name = "Label3"
+		Me.Label3.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Label3.Size = New System.Drawing.Size(113, 15)
+		Me.Label3.TabIndex = 51
+		Me.Label3.Text = "Branch"
+		Me.Label11.BackColor = System.Drawing.Color.FromArgb(64, 64, 64)
+		Me.Label11.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Label11.ForeColor = System.Drawing.Color.White
+		Me.Label11.Location = New System.Drawing.Point(352, 48)
+		Me.Label11.Name = "Label11"
+		Me.Label11.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Label11.Size = New System.Drawing.Size(57, 15)
+		Me.Label11.TabIndex = 50
+		Me.Label11.Text = "Field"
+		Me.Label20.BackColor = System.Drawing.Color.FromArgb(64, 64, 64)
+		Me.Label20.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Label20.ForeColor = System.Drawing.Color.White
+		Me.Label20.Location = New System.Drawing.Point(129, 83)
+		Me.Label20.Name = "Label20"
+		Me.Label20.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Label20.Size = New System.Drawing.Size(97, 17)
+		Me.Label20.TabIndex = 38
+		Me.Label20.Text = "Received"
+		Me.Label20.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+		Me.Label23.BackColor = System.Drawing.Color.FromArgb(64, 64, 64)
+		Me.Label23.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Label23.ForeColor = System.Drawing.Color.White
+		Me.Label23.Location = New System.Drawing.Point(56, 83)
+		Me.Label23.Name = "Label23"
+		Me.Label23.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Label23.Size = New System.Drawing.Size(73, 17)
+		Me.Label23.TabIndex = 37
+		Me.Label23.Text = "Currency"
+		Me.Label23.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+		Me.Label24.BackColor = System.Drawing.Color.FromArgb(64, 64, 64)
+		Me.Label24.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Label24.ForeColor = System.Drawing.Color.White
+		Me.Label24.Location = New System.Drawing.Point(8, 157)
+		Me.Label24.Name = "Label24"
+		Me.Label24.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Label24.Size = New System.Drawing.Size(121, 15)
+		Me.Label24.TabIndex = 36
+		Me.Label24.Text = "Expenditure"
+		Me.Label25.BackColor = System.Drawing.Color.FromArgb(64, 64, 64)
+		Me.Label25.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Label25.ForeColor = System.Drawing.Color.White
+		Me.Label25.Location = New System.Drawing.Point(8, 133)
+		Me.Label25.Name = "Label25"
+		Me.Label25.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Label25.Size = New System.Drawing.Size(121, 15)
+		Me.Label25.TabIndex = 35
+		Me.Label25.Text = "Credit to"
+		Me.Label31.BackColor = System.Drawing.Color.FromArgb(64, 64, 64)
+		Me.Label31.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Label31.ForeColor = System.Drawing.Color.White
+		Me.Label31.Location = New System.Drawing.Point(329, 72)
+		Me.Label31.Name = "Label31"
+		Me.Label31.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Label31.Size = New System.Drawing.Size(75, 28)
+		Me.Label31.TabIndex = 33
+		Me.Label31.Text = "Difference"
+		Me.Label31.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+		Me.Label32.BackColor = System.Drawing.Color.FromArgb(64, 64, 64)
+		Me.Label32.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Label32.ForeColor = System.Drawing.Color.White
+		Me.Label32.Location = New System.Drawing.Point(226, 83)
+		Me.Label32.Name = "Label32"
+		Me.Label32.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Label32.Size = New System.Drawing.Size(102, 17)
+		Me.Label32.TabIndex = 32
+		Me.Label32.Text = "InforEuro F10"
+		Me.Label32.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+		Me.Label18.BackColor = System.Drawing.Color.FromArgb(64, 64, 64)
+		Me.Label18.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Label18.ForeColor = System.Drawing.Color.White
+		Me.Label18.Location = New System.Drawing.Point(404, 72)
+		Me.Label18.Name = "Label18"
+		Me.Label18.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Label18.Size = New System.Drawing.Size(97, 28)
+		Me.Label18.TabIndex = 31
+		Me.Label18.Text = "Local Expenditure"
+		Me.Label18.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+		Me.Label17.BackColor = System.Drawing.Color.FromArgb(64, 64, 64)
+		Me.Label17.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Label17.ForeColor = System.Drawing.Color.White
+		Me.Label17.Location = New System.Drawing.Point(501, 83)
+		Me.Label17.Name = "Label17"
+		Me.Label17.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Label17.Size = New System.Drawing.Size(97, 17)
+		Me.Label17.TabIndex = 30
+		Me.Label17.Text = "Net received"
+		Me.Label17.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+		Me.Label30.BackColor = System.Drawing.Color.FromArgb(64, 64, 64)
+		Me.Label30.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Label30.ForeColor = System.Drawing.Color.White
+		Me.Label30.Location = New System.Drawing.Point(8, 181)
+		Me.Label30.Name = "Label30"
+		Me.Label30.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Label30.Size = New System.Drawing.Size(121, 15)
+		Me.Label30.TabIndex = 29
+		Me.Label30.Text = "Change difference"
+		Me.DCBanca1.FormattingEnabled = True
+		Me.DCBanca1.Location = New System.Drawing.Point(95, 157)
+		Me.DCBanca1.Name = "DCBanca1"
+		Me.DCBanca1.Size = New System.Drawing.Size(627, 21)
+		Me.DCBanca1.TabIndex = 5
+		Me.Label7.BackColor = System.Drawing.SystemColors.Control
+		Me.Label7.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Label7.ForeColor = System.Drawing.Color.FromArgb(0, 0, 128)
+		Me.Label7.Location = New System.Drawing.Point(133, 48)
+		Me.Label7.Name = "Label7"
+		Me.Label7.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Label7.Size = New System.Drawing.Size(95, 15)
+		Me.Label7.TabIndex = 64
+		Me.Label7.Text = "Use InforEuro"
+		Me.Label7.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+		Me.Label5.BackColor = System.Drawing.SystemColors.Control
+		Me.Label5.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Label5.ForeColor = System.Drawing.Color.FromArgb(0, 0, 128)
+		Me.Label5.Location = New System.Drawing.Point(2, 185)
+		Me.Label5.Name = "Label5"
+		Me.Label5.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Label5.Size = New System.Drawing.Size(87, 15)
+		Me.Label5.TabIndex = 62
+		Me.Label5.Text = "Description"
+		Me.Label14.BackColor = System.Drawing.SystemColors.Control
+		Me.Label14.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Label14.ForeColor = System.Drawing.Color.FromArgb(0, 0, 128)
+		Me.Label14.Location = New System.Drawing.Point(2, 160)
+		Me.Label14.Name = "Label14"
+		Me.Label14.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Label14.Size = New System.Drawing.Size(87, 15)
+		Me.Label14.TabIndex = 61
+		Me.Label14.Text = "Debit to"
+		Me.Label13.BackColor = System.Drawing.SystemColors.Control
+		Me.Label13.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Label13.ForeColor = System.Drawing.Color.FromArgb(0, 0, 128)
+		Me.Label13.Location = New System.Drawing.Point(2, 212)
+		Me.Label13.Name = "Label13"
+		Me.Label13.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Label13.Size = New System.Drawing.Size(87, 15)
+		Me.Label13.TabIndex = 58
+		Me.Label13.Text = "Account"
+		Me.Label13.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+		Me.Label13.Visible = False
+		Me.Label1.BackColor = System.Drawing.SystemColors.Control
+		Me.Label1.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Label1.ForeColor = System.Drawing.Color.FromArgb(0, 0, 128)
+		Me.Label1.Location = New System.Drawing.Point(1, 48)
+		Me.Label1.Name = "Label1"
+		Me.Label1.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Label1.Size = New System.Drawing.Size(57, 15)
+		Me.Label1.TabIndex = 48
+		Me.Label1.Text = "Date"
+		Me.Label2.BackColor = System.Drawing.SystemColors.Control
+		Me.Label2.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Label2.ForeColor = System.Drawing.Color.FromArgb(0, 0, 128)
+		Me.Label2.Location = New System.Drawing.Point(254, 48)
+		Me.Label2.Name = "Label2"
+		Me.Label2.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Label2.Size = New System.Drawing.Size(66, 15)
+		Me.Label2.TabIndex = 47
+		Me.Label2.Text = "Project"
+		Me.Label2.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+		Me.Label22.BackColor = System.Drawing.SystemColors.Control
+		Me.Label22.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Label22.ForeColor = System.Drawing.Color.FromArgb(0, 0, 128)
+		Me.Label22.Location = New System.Drawing.Point(1, 82)
+		Me.Label22.Name = "Label22"
+		Me.Label22.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Label22.Size = New System.Drawing.Size(57, 15)
+		Me.Label22.TabIndex = 46
+		Me.Label22.Text = "Branch"
+		Me.Label10.BackColor = System.Drawing.SystemColors.Control
+		Me.Label10.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Label10.ForeColor = System.Drawing.Color.FromArgb(0, 0, 128)
+		Me.Label10.Location = New System.Drawing.Point(1, 123)
+		Me.Label10.Name = "Label10"
+		Me.Label10.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Label10.Size = New System.Drawing.Size(57, 15)
+		Me.Label10.TabIndex = 45
+		Me.Label10.Text = "Field"
+		Me.Label21.BackColor = System.Drawing.Color.FromArgb(128, 128, 255)
+		Me.Label21.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Label21.Font = New System.Drawing.Font("Arial", 14.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		Me.Label21.ForeColor = System.Drawing.Color.White
+		Me.Label21.Location = New System.Drawing.Point(-64, 0)
+		Me.Label21.Name = "Label21"
+		Me.Label21.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Label21.Size = New System.Drawing.Size(853, 30)
+		Me.Label21.TabIndex = 21
+		Me.Label21.Text = "Exchange of currency"
+		Me.Label21.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+		Me.BackColor = System.Drawing.SystemColors.Control
+		Me.ClientSize = New System.Drawing.Size(725, 552)
+		Me.Controls.Add(Me.ComboLingua)
+		Me.Controls.Add(Me.Check1)
+		Me.Controls.Add(Me.Descrizione)
+		Me.Controls.Add(Me.Combo4)
+		Me.Controls.Add(Me.Combo7)
+		Me.Controls.Add(Me.Iddate)
+		Me.Controls.Add(Me.Frame5)
+		Me.Controls.Add(Me.Frame4)
+		Me.Controls.Add(Me.ComboSedeAmm)
+		Me.Controls.Add(Me.ComboSede)
+		Me.Controls.Add(Me.DcProgetto)
+		Me.Controls.Add(Me.Frame7)
+		Me.Controls.Add(Me.DCBanca1)
+		Me.Controls.Add(Me.Label7)
+		Me.Controls.Add(Me.Label5)
+		Me.Controls.Add(Me.Label14)
+		Me.Controls.Add(Me.Label13)
+		Me.Controls.Add(Me.Label1)
+		Me.Controls.Add(Me.Label2)
+		Me.Controls.Add(Me.Label22)
+		Me.Controls.Add(Me.Label10)
+		Me.Controls.Add(Me.Label21)
+		Me.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
+		Me.Location = New System.Drawing.Point(65, -8)
+		Me.MaximizeBox = False
+		Me.Name = "TransfersHQCambiaValutaIE"
+		Me.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+		Me.Frame5.ResumeLayout(False)
+		Me.Frame5.PerformLayout()
+		Me.Frame4.ResumeLayout(False)
+		Me.Frame4.PerformLayout()
+		Me.Frame7.ResumeLayout(False)
+		Me.Frame7.PerformLayout()
+		Me.ResumeLayout(False)
+		Me.PerformLayout()
+
+	End Sub
+#End Region 
+End Class

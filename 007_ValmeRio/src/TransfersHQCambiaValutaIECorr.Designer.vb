@@ -1,0 +1,5 @@
+Partial Class TransfersHQCambiaValutaIECorr
+    Inherits System.Windows.Forms.Form
+
+    Public WithEvents Label21 As System.Windows.Forms.Label
+End Class

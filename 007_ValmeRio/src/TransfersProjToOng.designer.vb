@@ -1,0 +1,54 @@
+Partial Class TransfersProjToOng
+    Inherits System.Windows.Forms.Form
+
+    Public WithEvents ComboSedeAmm As System.Windows.Forms.ComboBox
+    Public WithEvents Iddate As System.Windows.Forms.TextBox
+    Public WithEvents Frame5 As System.Windows.Forms.GroupBox
+    Public WithEvents Lifo As System.Windows.Forms.TextBox
+    Public WithEvents Check1 As System.Windows.Forms.CheckBox
+    Public WithEvents Description As System.Windows.Forms.TextBox
+    Public WithEvents Combo4 As System.Windows.Forms.ComboBox
+    Public WithEvents Combo7 As System.Windows.Forms.ComboBox
+    Public WithEvents NetTransferred As System.Windows.Forms.TextBox
+    Public WithEvents AmountInCurrency As System.Windows.Forms.TextBox
+    Public WithEvents ExchangeRate As System.Windows.Forms.TextBox
+    Public WithEvents DataCombo1 As System.Windows.Forms.ComboBox
+    Public WithEvents DCBanca1 As System.Windows.Forms.ComboBox
+    Public WithEvents Label15 As System.Windows.Forms.Label
+    Public WithEvents Label7 As System.Windows.Forms.Label
+    Public WithEvents Label14 As System.Windows.Forms.Label
+    Public WithEvents Label13 As System.Windows.Forms.Label
+    Public WithEvents Label6 As System.Windows.Forms.Label
+    Public WithEvents Label4 As System.Windows.Forms.Label
+    Public WithEvents Label12 As System.Windows.Forms.Label
+    Public WithEvents Label8 As System.Windows.Forms.Label
+    Public WithEvents Frame7 As System.Windows.Forms.GroupBox
+    Public WithEvents ExchangeRate_C As System.Windows.Forms.TextBox
+    Public WithEvents Combo51 As System.Windows.Forms.ComboBox
+    Public WithEvents CambiatiInforEuro As System.Windows.Forms.TextBox
+    Public WithEvents DiffCambioCambiati As System.Windows.Forms.TextBox
+    Public WithEvents received As System.Windows.Forms.TextBox
+    Public WithEvents grossbirr As System.Windows.Forms.TextBox
+    Public WithEvents Bankcharges As System.Windows.Forms.TextBox
+    Public WithEvents DataCombo2 As System.Windows.Forms.ComboBox
+    Public WithEvents DataCombo4 As System.Windows.Forms.ComboBox
+    Public WithEvents ComboSedeAmm1 As System.Windows.Forms.ComboBox
+    Public WithEvents ComboSede1 As System.Windows.Forms.ComboBox
+    Public WithEvents DcBanca2 As System.Windows.Forms.ComboBox
+    Public WithEvents DcDCambio As System.Windows.Forms.ComboBox
+    Public WithEvents DcSpese As System.Windows.Forms.ComboBox
+    Public WithEvents Label19 As System.Windows.Forms.Label
+    Public WithEvents Label16 As System.Windows.Forms.Label
+    Public WithEvents Label3 As System.Windows.Forms.Label
+    Public WithEvents Label11 As System.Windows.Forms.Label
+    Public WithEvents Label20 As System.Windows.Forms.Label
+    Public WithEvents Label23 As System.Windows.Forms.Label
+    Public WithEvents Label24 As System.Windows.Forms.Label
+    Public WithEvents Label25 As System.Windows.Forms.Label
+    Public WithEvents Label31 As System.Windows.Forms.Label
+    Public WithEvents Label32 As System.Windows.Forms.Label
+    Public WithEvents Label27 As System.Windows.Forms.Label
+    Public WithEvents Label18 As System.Windows.Forms.Label
+    Public WithEvents Label17 As System.Windows.Forms.Label
+    Public WithEvents Label30 As System.Windows.Forms.Label
+End Class

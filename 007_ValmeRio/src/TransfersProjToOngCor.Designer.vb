@@ -1,0 +1,57 @@
+Partial Class TransfersProjToOngCor
+    Inherits System.Windows.Forms.Form
+
+    Public WithEvents DataCombo4 As ComboBox
+    Public WithEvents ComboSedeAmm1 As ComboBox
+    Public WithEvents ComboSede1 As ComboBox
+    Public WithEvents DcBanca2 As ComboBox
+    Public WithEvents DcDCambio As ComboBox
+    Public WithEvents DcSpese As ComboBox
+    Public WithEvents Label30 As Label
+    Public WithEvents Label17 As Label
+    Public WithEvents Label18 As Label
+    Public WithEvents Label32 As Label
+    Public WithEvents Label31 As Label
+    Public WithEvents Label27 As Label
+    Public WithEvents Label25 As Label
+    Public WithEvents Label24 As Label
+    Public WithEvents Label23 As Label
+    Public WithEvents Label20 As Label
+    Public WithEvents Label11 As Label
+    Public WithEvents Label3 As Label
+    Public WithEvents Label16 As Label
+    Public WithEvents Label19 As Label
+    Public WithEvents Frame7 As GroupBox
+    Public WithEvents ExchangeRate As TextBox
+    Public WithEvents AmountInCurrency As TextBox
+    Public WithEvents NetTransferred As TextBox
+    Public WithEvents Combo7 As ComboBox
+    Public WithEvents Combo4 As ComboBox
+    Public WithEvents Description As TextBox
+    Public WithEvents Check1 As CheckBox
+    Public WithEvents Lifo As TextBox
+    Public WithEvents DataCombo1 As ComboBox
+    Public WithEvents DCBanca1 As ComboBox
+    Public WithEvents Label8 As Label
+    Public WithEvents Label12 As Label
+    Public WithEvents Label4 As Label
+    Public WithEvents Label6 As Label
+    Public WithEvents Label13 As Label
+    Public WithEvents Label14 As Label
+    Public WithEvents Label9 As Label
+    Public WithEvents Label7 As Label
+    Public WithEvents Label15 As Label
+    Public WithEvents Frame5 As GroupBox
+    Public WithEvents Iddate As TextBox
+    Public WithEvents Check2 As CheckBox
+    Public WithEvents Numerotransazione_D As TextBox
+    Public WithEvents Numerotransazione_C As TextBox
+    Public WithEvents Command4 As Button
+    Public WithEvents Command1 As Button
+    Public WithEvents Numerotransazione_S As TextBox
+    Public WithEvents Label26 As Label
+    Public WithEvents Frame4 As GroupBox
+    Public WithEvents ComboSedeAmm As ComboBox
+    Public WithEvents ComboSede As ComboBox
+    Public WithEvents DcProgetto As ComboBox
+End Class

@@ -1,0 +1,47 @@
+Partial Module TreatForms
+    Public L_Form() As String
+    Public I_load As Double
+	Public Sub LoadForm(ByRef NomeForm As String, ByRef SiNo As Boolean)
+        If SiNo = False Then
+        Else
+            I_load = I_load + 1
+            ReDim Preserve L_Form(I_load)
+            L_Form(I_load) = NomeForm
+        End If
+        ' Runs after the push, so the start screen always ends up as the only entry, even when
+        ' SiNo is False.
+        If LCase(NomeForm) = "avvio_1" Or IsNt(NomeForm) Then
+            I_load = 0
+            ReDim L_Form(0)
+            L_Form(0) = NomeForm
+        End If
+
+        ShowForm(NomeForm)
+    End Sub
+
+    Public Sub ReplForm(ByRef NomeForm As String)
+        ' Overwrites the top entry, so the history length stays the same.
+        L_Form(I_load) = NomeForm
+        ShowForm(NomeForm)
+    End Sub
+
+    Public Sub Back_Form()
+        ' From index 0 this clamps back to 0 and shows the first screen again.
+        I_load = I_load - 1
+        If IsNt(I_load) Or I_load < 0 Then I_load = 0
+        ReDim Preserve L_Form(I_load)
+        ViewForm(L_Form(I_load))
+    End Sub
+
+    Public Function IsLd(ByRef F_Form As String) As Boolean
+        Dim i As Integer
+        For i = 0 To I_load
+            Stringa = L_Form(i)
+            If LCase(L_Form(i)) = LCase(F_Form) Then
+                Return True
+            End If
+        Next
+        Return False
+    End Function
+
+End Module
