@@ -69,6 +69,7 @@ Module ModuliUniversali
 
     Public SqlCmd As New SqlClient.SqlCommand
     Public StringaCsRs As String
+    Public StringaCs As String
     Public FItalia As Boolean  ' data ritornata in formato italiano o in formato americalo
     Public F_NumToDate As String
     ''' <summary>
