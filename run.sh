@@ -1,35 +1,48 @@
 #!/bin/bash
 # The suite's one entry point on Linux (Mono). See README.md.
-#   ./run.sh test                 build everything, start the SQL Server stand-in, run every test project
+#   ./run.sh test                 build everything, then run every test project, each against a
+#                                 fresh SQL Server stand-in and working folder
 #   ./run.sh start <Program>      start a program (ZenvoNix, TortaRel, SYVABEXAdjustDsn, Syvabex,
 #                                 SYVABEXAdjustDsnClient, ValmeRio, InstallaDataBaseSyvabex, AddKeys)
-#   ./run.sh server               start the SQL Server stand-in (127.0.0.1:1433) if it is not running
+#   ./run.sh server               start the SQL Server stand-in if it is not running
 #   ./run.sh build                build everything
+# SUITE_SQL_PORT sets the stand-in's port (1433), SUITE_RUN the folder of the run's files (.run).
 set -e
 ROOT=$(cd "$(dirname "$0")" && pwd)
 RUN=${SUITE_RUN:-$ROOT/.run}
+PORT=${SUITE_SQL_PORT:-1433}
+SERVER=127.0.0.1; [ "$PORT" = 1433 ] || SERVER=127.0.0.1,$PORT
 XUNIT=${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe
 mkdir -p "$RUN"
 export MONO_IOMAP=all
+# The suite is Italian: dates such as "31/12/2018" in its code are read in the Italian way.
+export LANG=it_IT.UTF-8
+# Mono's SqlClient makes an integrated login through gss-ntlmssp, which reads this user.
 export NTLM_USER_FILE=$RUN/ntlm_user
-[ -f "$NTLM_USER_FILE" ] || echo "SUITE:suite:suite" > "$NTLM_USER_FILE"
+[ -f "$NTLM_USER_FILE" ] || echo "WORKGROUP:suite:suite" > "$NTLM_USER_FILE"
+# unixODBC's SQLConfigDataSource needs a setup library for the "SQL Server" driver that the
+# programs name; the shim in stubs/native is that library.
+export ODBCSYSINI=$RUN/odbc
+mkdir -p "$ODBCSYSINI"
+printf '[SQL Server]\nDescription = SQL Server stand-in (stubs/SqlServer)\nSetup = %s\n' "$ROOT/stubs/native/libwinapi.so" > "$ODBCSYSINI/odbcinst.ini"
+touch "$ODBCSYSINI/odbc.ini"
 
 build() {
     dotnet build "$ROOT/Suite.sln" -nologo -v q -clp:ErrorsOnly
-    if [ -f "$ROOT/stubs/native/winapi.c" ]; then
-        gcc -shared -fPIC -o "$ROOT/stubs/native/libwinapi.so" "$ROOT/stubs/native/winapi.c"
-    fi
+    gcc -shared -fPIC -o "$ROOT/stubs/native/libwinapi.so" "$ROOT/stubs/native/winapi.c"
 }
 
-port_open() { (exec 3<>/dev/tcp/127.0.0.1/1433) 2>/dev/null; }
-
-server() {
-    port_open && return 0
-    [ -f "$ROOT/stubs/SqlServer/bin/Debug/SqlServer.exe" ] || dotnet build "$ROOT/stubs/SqlServer/SqlServer.vbproj" -nologo -v q -clp:ErrorsOnly
-    mkdir -p "$RUN/sqldata"
-    nohup mono "$ROOT/stubs/SqlServer/bin/Debug/SqlServer.exe" --port 1433 --data "$RUN/sqldata" > "$RUN/sqlserver.log" 2>&1 &
-    for i in $(seq 1 100); do port_open && return 0; sleep 0.2; done
-    echo "the SQL Server stand-in did not start; see $RUN/sqlserver.log" >&2; return 1
+# Without a desktop the programs get a virtual screen with a window manager (Mono raises a form's
+# Activated only when a window manager gives it the focus).
+display() {
+    [ -n "$DISPLAY" ] && return 0
+    export DISPLAY=:${SUITE_DISPLAY:-77}
+    if [ ! -S "/tmp/.X11-unix/X${DISPLAY#:}" ]; then
+        (Xvfb "$DISPLAY" -screen 0 1280x1024x24 -nolisten tcp > "$RUN/xvfb.log" 2>&1 &)
+        for i in $(seq 1 50); do [ -S "/tmp/.X11-unix/X${DISPLAY#:}" ] && break; sleep 0.1; done
+        (openbox > "$RUN/openbox.log" 2>&1 &)
+        sleep 1
+    fi
 }
 
 # A working folder holding C:/coge as the programs' Windows paths expect it. Mono turns the
@@ -41,11 +54,27 @@ layout() {
     ln -sfn coge "$w/C:/Coge"; ln -sfn coge "$w/C:/CoGe"; ln -sfn coge "$w/C:/COGE"
     ln -sfn cogedati "$c/CogeDati"; ln -sfn cogedati "$c/Cogedati"; ln -sfn cogedati "$c/CoGeDati"
     ln -sfn sedi "$c/Sedi"
-    printf 'Driver=SQL Server;Server=127.0.0.1;UID=;PWD=;' > "$c/IndirizzoServer.txt"
-    printf 'Driver=SQL Server;Server=127.0.0.1;UID=;PWD=;' > "$c/IndirizzoServerLocal.txt"
-    printf '127.0.0.1' > "$c/NomeServer.txt"
-    printf '127.0.0.1' > "$c/NomeServerLocal.txt"
-    cp -n "$ROOT"/007_ValmeRio/Files/* "$c/Files/" 2>/dev/null || true
+    printf 'Driver=SQL Server;Server=%s;UID=;PWD=;' "$SERVER" > "$c/IndirizzoServer.txt"
+    printf 'Driver=SQL Server;Server=%s;UID=;PWD=;' "$SERVER" > "$c/IndirizzoServerLocal.txt"
+    printf '%s' "$SERVER" > "$c/NomeServer.txt"
+    printf '%s' "$SERVER" > "$c/NomeServerLocal.txt"
+    cp -n "$ROOT"/007_ValmeRio/Files/* "$c/Files/"
+}
+
+port_open() { (exec 3<>"/dev/tcp/127.0.0.1/$PORT") 2>/dev/null; }
+
+# The stand-in runs in a working folder: BACKUP/RESTORE paths such as C:\Coge\Backup\x.bak land
+# in that folder's C:/coge, where the programs see them too.
+server() {
+    local w=$1 data=$2
+    [ -f "$ROOT/stubs/SqlServer/bin/Debug/SqlServer.exe" ] || dotnet build "$ROOT/stubs/SqlServer/SqlServer.vbproj" -nologo -v q -clp:ErrorsOnly
+    mkdir -p "$data"
+    cd "$w"
+    nohup mono "$ROOT/stubs/SqlServer/bin/Debug/SqlServer.exe" --port "$PORT" --data "$data" > "$data/server.log" 2>&1 &
+    SERVER_PID=$!
+    cd - > /dev/null
+    for i in $(seq 1 100); do port_open && return 0; sleep 0.2; done
+    echo "the SQL Server stand-in did not start; see $data/server.log" >&2; return 1
 }
 
 program() {
@@ -57,26 +86,35 @@ program() {
 
 case "$1" in
 build) build ;;
-server) server ;;
+server)
+    layout "$RUN/work"
+    port_open || server "$RUN/work" "$RUN/sqldata"
+    ;;
 start)
     exe=$(program "$2")
-    server
     layout "$RUN/work"
-    cp -f "$ROOT/stubs/native/libwinapi.so" "$(dirname "$exe")/" 2>/dev/null || true
+    port_open || server "$RUN/work" "$RUN/sqldata"
+    display
     cd "$RUN/work"
     shift 2
     exec mono "$exe" "$@"
     ;;
 test)
     build
-    server
-    rm -rf "$RUN/tests"; layout "$RUN/tests"
+    if port_open; then echo "port $PORT is in use: stop that SQL Server stand-in first" >&2; exit 1; fi
+    display
     status=0
-    for dll in "$ROOT"/tests/*/bin/Debug/*.Tests.dll; do
-        cp -f "$ROOT/stubs/native/libwinapi.so" "$(dirname "$dll")/" 2>/dev/null || true
-        (cd "$RUN/tests" && xvfb-run -a -s "-screen 0 1280x1024x24" mono "$XUNIT" "$dll" -parallel none -noshadow) || status=1
+    for proj in $(grep -o 'tests\\[^"]*\.Tests\.[a-z]*proj' "$ROOT/Suite.sln" | tr '\\' /); do
+        dll=$ROOT/$(dirname "$proj")/bin/Debug/$(basename "${proj%.*}").dll
+        w=$RUN/tests/$(basename "$dll" .dll)
+        rm -rf "$w"; layout "$w"
+        server "$w" "$w/sqldata"
+        # The runner works in the test's own folder: C: there is the working folder's.
+        ln -sfn "$w/C:" "$(dirname "$dll")/C:"
+        (cd "$w" && mono "$XUNIT" "$dll" -parallel none -noshadow) || status=1
+        kill "$SERVER_PID"; wait "$SERVER_PID" 2>/dev/null || true
     done
     exit $status
     ;;
-*) sed -n 2,8p "$0"; exit 2 ;;
+*) sed -n 2,10p "$0"; exit 2 ;;
 esac

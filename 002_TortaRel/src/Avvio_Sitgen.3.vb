@@ -327,7 +327,7 @@ Partial Public Class Avvio_Sitgen
    Private Sub DCBItems3_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DCBItems3.SelectionChangeCommitted
       If DCBItems3.SelectedValue Is Nothing Then Exit Sub
       C_Conto = DCBItems3.SelectedValue
-      DCBItems3.Text = DCBItems3.SelectedItem.ToString
+      DCBItems3.Text = DCBItems3.GetItemText(DCBItems3.SelectedItem)
       If IsNt(C_Conto) Then Exit Sub
       ' The form stays disabled while the three updates run, so no other row or account can be
       ' picked midway.

@@ -501,7 +501,7 @@ errori:
         End If
 
         C_Conto = DCBitems4.SelectedValue
-        DCBItem1.Text = DCBitems4.SelectedItem.ToString
+        DCBItem1.Text = DCBitems4.GetItemText(DCBitems4.SelectedItem)
 
         If Not IsNt(C_Conto) Then
             ' id_tabella names the BusteTabellaContiUtili row to update. Without it nothing is

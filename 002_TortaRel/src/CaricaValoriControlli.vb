@@ -13,7 +13,7 @@ Module CaricaValoriControlli
         Dove.Cursor = Cursors.Default
 
     End Sub
-    Public Function TrovaColonnaNome(Grid, Chiave As String) As Integer
+    Public Function TrovaColonnaNome(Grid As Object, Chiave As String) As Integer
         On Error Resume Next
 
         TrovaColonnaNome = Nothing
@@ -27,7 +27,7 @@ Module CaricaValoriControlli
 Uscita:
 
     End Function
-    Public Function ControllaCheckCell(Grid, Colonna As Integer) As Integer
+    Public Function ControllaCheckCell(Grid As Object, Colonna As Integer) As Integer
 
 
         On Error Resume Next
@@ -75,7 +75,7 @@ Uscita:
 
 
     End Sub
-    Public Sub CaricaCB(ByVal Combo, ByVal S_Query As String, ByVal NomeDes As String, ByVal NomeId As String)
+    Public Sub CaricaCB(ByVal Combo As Object, ByVal S_Query As String, ByVal NomeDes As String, ByVal NomeId As String)
         On Error Resume Next
 
         Apri_Cs()
@@ -118,7 +118,7 @@ fine:
         Combo.text = ""
 
     End Sub
-    Public Sub CaricaCBProject(ByVal Combo, ByVal Aperto As Boolean)
+    Public Sub CaricaCBProject(ByVal Combo As Object, ByVal Aperto As Boolean)
         On Error Resume Next
 
         Apri_Cs()
@@ -144,7 +144,7 @@ fine:
         Combo.text = ""
 
     End Sub
-    Public Sub CaricaCBBLines(ByVal Combo, ByVal C_Progetto As Double, ByVal Hq As Boolean, ByVal Alfa As Boolean)
+    Public Sub CaricaCBBLines(ByVal Combo As Object, ByVal C_Progetto As Double, ByVal Hq As Boolean, ByVal Alfa As Boolean)
         On Error Resume Next
 
         Apri_Cs()
@@ -174,7 +174,7 @@ fine:
         Combo.text = ""
 
     End Sub
-    Public Sub CaricaCBGCoge(ByVal Combo, ByVal Alfa As Boolean)
+    Public Sub CaricaCBGCoge(ByVal Combo As Object, ByVal Alfa As Boolean)
         On Error Resume Next
 
         Apri_Cs()
@@ -267,7 +267,7 @@ fine:
         Combo.text = ""
 
     End Sub
-    Public Sub CaricaCBValuteLoco(ByVal Combo, ByVal C_sede As Double)
+    Public Sub CaricaCBValuteLoco(ByVal Combo As Object, ByVal C_sede As Double)
         On Error Resume Next
 
         Apri_Cs()
@@ -540,7 +540,7 @@ fine:
         Combo.text = ""
 
     End Sub
-    Public Sub CaricaCBT(ByVal Combo, ByVal S_Query As String, ByVal NomeDes As String, ByVal NomeId As String, ByVal NomeDbT As String)
+    Public Sub CaricaCBT(ByVal Combo As Object, ByVal S_Query As String, ByVal NomeDes As String, ByVal NomeId As String, ByVal NomeDbT As String)
         On Error Resume Next
 
         Dim cnn As New ADODB.Connection
@@ -566,7 +566,7 @@ fine:
         Combo.text = ""
 
     End Sub
-    Public Function CaricaValore(ByRef Sorgente As String, ByRef NomeCampo As String, ByRef Codice As String, ByRef Campo) As String
+    Public Function CaricaValore(ByRef Sorgente As String, ByRef NomeCampo As String, ByRef Codice As String, ByRef Campo As Object) As String
 
         CaricaValore = ""
         If IsNt(Campo) Then Campo = 0
@@ -594,7 +594,7 @@ CaricaValore:
         Resume Next
         Exit Function
     End Function
-    Public Function CaricaValoreDBTemp(ByRef Sorgente As String, ByRef NomeCampo As String, ByRef Codice As String, ByRef Campo, ByVal NomeDbT As String) As String
+    Public Function CaricaValoreDBTemp(ByRef Sorgente As String, ByRef NomeCampo As String, ByRef Codice As String, ByRef Campo As Object, ByVal NomeDbT As String) As String
         CaricaValoreDBTemp = ""
         Dim cn0 As New ADODB.Connection
         cn0.Open(ConnServer & "DATABase=" & NomeDbT)

@@ -12,6 +12,7 @@ Friend Class CondizioniPagamento
     Dim i As Integer
     Dim Absolute_Position As Double
     Dim ImportoConVirgola As String
+    Const MaxChars As Integer = 32767
 
     Private statusStrip1 As StatusStrip = New StatusStrip()
     Private filterStatusLabel As ToolStripStatusLabel = New ToolStripStatusLabel()
@@ -630,7 +631,7 @@ Friend Class CondizioniPagamento
 
         End If
         C_Decorrenza = IDDecorrenza.SelectedValue
-        IDDecorrenza.Text = IDDecorrenza.SelectedItem.ToString
+        IDDecorrenza.Text = IDDecorrenza.GetItemText(IDDecorrenza.SelectedItem)
 
         RataAnticipo.Focus()
 

@@ -40,10 +40,12 @@ Module DataLicenza
         On Error Resume Next
         rrcd1.Open(TblInput, CnLicenza, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
-        ' Only the first row of ControlloLicenza is checked.
+        ' Only the first row of ControlloLicenza is checked. A new table gets its first row here.
         rrcd1.MoveFirst()
+        If rrcd1.EOF Then rrcd1.AddNew()
 
-        If rrcd1.Fields("ChiaveAccesso").Value = ChiaveAccesso Then
+        ' A Null key is no key (as in VB6, where Null = x is not True).
+        If Not IsNt(rrcd1.Fields("ChiaveAccesso").Value) AndAlso rrcd1.Fields("ChiaveAccesso").Value = ChiaveAccesso Then
         Else
             If IsNt(rrcd1.Fields("ChiaveAccesso").Value) Then
                 If IsNt(rrcd1.Fields("DataDemo").Value) Then

@@ -197,7 +197,7 @@ Partial Friend Class FrmDatiAzienda
         ' DCPagamento1 feeds IdIncasso (collection terms). Its value field is IDPagamento of
         ' CondizioniPagamento, the same table as DCPagamento2.
         C_incasso = DCPagamento1.SelectedValue 'databound to value field
-        DCPagamento1.Text = DCPagamento1.SelectedItem.ToString 'databound to DisplayMember field
+        DCPagamento1.Text = DCPagamento1.GetItemText(DCPagamento1.SelectedItem) 'databound to DisplayMember field
         DCPagamento2.Focus()
     End Sub
 
@@ -246,7 +246,7 @@ Partial Friend Class FrmDatiAzienda
         End If
         ' DCPagamento2 feeds the IDPagamento column (payment terms).
         C_Pagamento = DCPagamento2.SelectedValue 'databound to value field
-        DCPagamento2.Text = DCPagamento2.SelectedItem.ToString 'databound to DisplayMember field
+        DCPagamento2.Text = DCPagamento2.GetItemText(DCPagamento2.SelectedItem) 'databound to DisplayMember field
         Codice_fiscale.Focus()
     End Sub
     Private Sub DcPagamento2_KeyUp(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles DCPagamento2.KeyUp
@@ -281,7 +281,7 @@ Partial Friend Class FrmDatiAzienda
         End If
         C_Id = 0.0
         C_Id = DataCombo1.SelectedValue 'databound to value field
-        DataCombo1.Text = DataCombo1.SelectedItem.ToString 'databound to DisplayMember field
+        DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem) 'databound to DisplayMember field
         Cap.Focus()
     End Sub
 	Private Sub DataCombo1__KeyUp(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles DataCombo1.KeyUp
@@ -323,7 +323,7 @@ Partial Friend Class FrmDatiAzienda
             If IsNt(rrwchk.Fields("COD_CAP").Value) = False Then
                 ' Padded to five digits only for the prefix comparison below, e.g. 100 becomes
                 ' "00100".
-                ApriDbSede.Stringa = Format(rrwchk.Fields("COD_CAP").Value, "00000")
+                ApriDbSede.Stringa = Microsoft.VisualBasic.Format(rrwchk.Fields("COD_CAP").Value, "00000")
                 ' Only a CAP whose first three digits differ from the town's is replaced, so a
                 ' more specific code the user typed for the same area survives. Example: typed
                 ' "00187", town gives "00100"; the prefixes "001" match, so "00187" stays.
@@ -376,7 +376,7 @@ Partial Friend Class FrmDatiAzienda
         On Error Resume Next
 
         C_Stato = DataCombo2.SelectedValue 'databound to value field
-        DataCombo2.Text = DataCombo2.SelectedItem.ToString 'databound to DisplayMember field
+        DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem) 'databound to DisplayMember field
         IdPaese.Text = CaricaValore("stati", "Code", "idstato", C_Stato)
         IdPaese.Focus()
     End Sub
@@ -1052,7 +1052,7 @@ Partial Friend Class FrmDatiAzienda
         End If
         ' The code is kept for saving, and the hidden RegimeFisco box gets the matching name.
         C_RegimeFiscale = DcFisco.SelectedValue 'databound to value field
-        DcFisco.Text = DcFisco.SelectedItem.ToString 'databound to DisplayMember field
+        DcFisco.Text = DcFisco.GetItemText(DcFisco.SelectedItem) 'databound to DisplayMember field
         RegimeFisco.Text = CaricaLikeValore("FE_RegimeFiscale", "Nome", "Code", C_RegimeFiscale)
         Attivita.Focus()
     End Sub

@@ -69,60 +69,60 @@ Friend Class TabelleBustePaga
     Private Sub DcCombo0_SelectionChangeCommitted(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DcCombo0.SelectionChangeCommitted
         If DcCombo0.SelectedValue Is Nothing Then Exit Sub
         IdIrpef = (DcCombo0.SelectedValue)
-        DcCombo0.Text = DcCombo0.SelectedItem.ToString
+        DcCombo0.Text = DcCombo0.GetItemText(DcCombo0.SelectedItem)
         ' Focus moves down the combos in screen order and ends on the save button.
         DcCombo1.Focus()
     End Sub
     Private Sub DcCombo1_SelectionChangeCommitted(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DcCombo1.SelectionChangeCommitted
         If DcCombo1.SelectedValue Is Nothing Then Exit Sub
         IdIrpefReg = (DcCombo1.SelectedValue)
-        DcCombo1.Text = DcCombo1.SelectedItem.ToString
+        DcCombo1.Text = DcCombo1.GetItemText(DcCombo1.SelectedItem)
         DcCombo2.Focus()
     End Sub
     Private Sub DcCombo2_SelectionChangeCommitted(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DcCombo2.SelectionChangeCommitted
         If DcCombo2.SelectedValue Is Nothing Then Exit Sub
         IdIrpefCom = (DcCombo2.SelectedValue)
-        DcCombo2.Text = DcCombo2.SelectedItem.ToString
+        DcCombo2.Text = DcCombo2.GetItemText(DcCombo2.SelectedItem)
         DcCombo3.Focus()
     End Sub
     Private Sub DcCombo3_SelectionChangeCommitted(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DcCombo3.SelectionChangeCommitted
         If DcCombo3.SelectedValue Is Nothing Then Exit Sub
         IdInpsP = (DcCombo3.SelectedValue)
-        DcCombo3.Text = DcCombo3.SelectedItem.ToString
+        DcCombo3.Text = DcCombo3.GetItemText(DcCombo3.SelectedItem)
         DcCombo4.Focus()
     End Sub
     Private Sub DcCombo4_SelectionChangeCommitted(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DcCombo4.SelectionChangeCommitted
         If DcCombo4.SelectedValue Is Nothing Then Exit Sub
         IdInailP = (DcCombo4.SelectedValue)
-        DcCombo4.Text = DcCombo4.SelectedItem.ToString
+        DcCombo4.Text = DcCombo4.GetItemText(DcCombo4.SelectedItem)
         DcCombo5.Focus()
     End Sub
     Private Sub DcCombo5_SelectionChangeCommitted(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DcCombo5.SelectionChangeCommitted
         If DcCombo5.SelectedValue Is Nothing Then Exit Sub
         ' Combo 5 sets IdCInpsE, from which the save derives IdGInpsE.
         IdCInpsE = (DcCombo5.SelectedValue)
-        DcCombo5.Text = DcCombo5.SelectedItem.ToString
+        DcCombo5.Text = DcCombo5.GetItemText(DcCombo5.SelectedItem)
         DcCombo6.Focus()
     End Sub
     Private Sub DcCombo6_SelectionChangeCommitted(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DcCombo6.SelectionChangeCommitted
         If DcCombo6.SelectedValue Is Nothing Then Exit Sub
         ' Combo 6 sets IdCInailE, from which the save derives IdGInailE.
         IdCInailE = (DcCombo6.SelectedValue)
-        DcCombo6.Text = DcCombo6.SelectedItem.ToString
+        DcCombo6.Text = DcCombo6.GetItemText(DcCombo6.SelectedItem)
         DcCombo7.Focus()
     End Sub
     Private Sub DcCombo7_SelectionChangeCommitted(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DcCombo7.SelectionChangeCommitted
         If DcCombo7.SelectedValue Is Nothing Then Exit Sub
         ' Combo 7 sets IdCAltriFondiE, from which the save derives IdGAltriFondiE.
         IdCAltriFondiE = (DcCombo7.SelectedValue)
-        DcCombo7.Text = DcCombo7.SelectedItem.ToString
+        DcCombo7.Text = DcCombo7.GetItemText(DcCombo7.SelectedItem)
         DcCombo8.Focus()
     End Sub
     Private Sub DcCombo8_SelectionChangeCommitted(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DcCombo8.SelectionChangeCommitted
         If DcCombo8.SelectedValue Is Nothing Then Exit Sub
         ' The last combo hands focus to the save button rather than wrapping to the first.
         IdAltriFondiP = (DcCombo8.SelectedValue)
-        DcCombo8.Text = DcCombo8.SelectedItem.ToString
+        DcCombo8.Text = DcCombo8.GetItemText(DcCombo8.SelectedItem)
         Command9.Focus()
     End Sub
     ''' <summary>

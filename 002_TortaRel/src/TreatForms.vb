@@ -57,7 +57,7 @@ Module TreatForms
                 CondizioniPagamento.Show()
             Case "CondizioniPagamentoDecorrenza"
                 CondizioniPagamentoDecorrenza.Show()
-            Case "frmcomuni"
+            Case "frmComuni"
                 frmComuni.Show()
             Case "frmDatiAzienda"
                 FrmDatiAzienda.Show()
@@ -89,7 +89,7 @@ Module TreatForms
                 CondizioniPagamento.Visible = True
             Case "CondizioniPagamentoDecorrenza"
                 CondizioniPagamentoDecorrenza.Visible = True
-            Case "frmcomuni"
+            Case "frmComuni"
                 frmComuni.Visible = True
             Case "frmDatiAzienda"
                 FrmDatiAzienda.Visible = True

@@ -63,7 +63,7 @@ Friend Class frmComuni
         If DataCombo1.SelectedValue Is Nothing Then Exit Sub
         ' The combo's value member is idStato, so this holds the state id and not its description.
         C_Stato = DataCombo1.SelectedValue
-        DataCombo1.Text = DataCombo1.SelectedItem.ToString
+        DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem)
         cmdSave.Focus()
     End Sub
 

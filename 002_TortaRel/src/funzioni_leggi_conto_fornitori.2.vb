@@ -1,16 +1,6 @@
 Partial Module funzioni_leggi_conto_fornitori
 
     ''' <summary>
-    ''' Parses with the current culture and formats with the invariant culture, so the number always
-    ''' reaches the SQL text with a point as the decimal separator. For example, "12,5" under an
-    ''' Italian culture becomes "12.5". A value that Convert.ToDecimal cannot convert throws instead
-    ''' of returning.
-    ''' </summary>
-    Private Function ValoreNumerico(ByVal valore As Object) As String
-        Return Convert.ToDecimal(valore, System.Globalization.CultureInfo.CurrentCulture).ToString(System.Globalization.CultureInfo.InvariantCulture)
-    End Function
-
-    ''' <summary>
     ''' Returns the first distinct idContoSad above zero for the project, or 0. When a project has
     ''' several such accounts, only the first row read is used.
     ''' </summary>

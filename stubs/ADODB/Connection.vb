@@ -70,7 +70,7 @@ Public Class Connection
         Return New SqlCommand(text, Sql) With {.CommandTimeout = timeout}
     End Function
 
-    ''' <summary>Splits key=value pairs; keys lower-cased, spaces and underscores kept, values may be quoted.</summary>
+    ''' <summary>Splits key=value pairs (values may be quoted) under normalised key names.</summary>
     Friend Shared Function ParseConnectionString(s As String) As Dictionary(Of String, String)
         Dim d As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
         Dim i = 0
@@ -169,12 +169,12 @@ Friend Module AdoError
         Return New COMException(message, code)
     End Function
 
-    ''' <summary>A server or driver error as ADO would raise it: the server's message, a timeout as 0x80040E31.</summary>
+    ''' <summary>A server or driver error as ADO would raise it: the first error's message, a timeout as 0x80040E31.</summary>
     Public Function From(ex As Exception) As Exception
         If TypeOf ex Is COMException Then Return ex
         Dim sq = TryCast(ex, SqlException)
-        If sq IsNot Nothing AndAlso sq.Number = -2 Then Return New COMException(sq.Message, Timeout)
-        If sq IsNot Nothing Then Return New COMException(sq.Message, SqlError)
+        If sq IsNot Nothing AndAlso sq.Number = -2 Then Return New COMException(sq.Errors(0).Message, Timeout)
+        If sq IsNot Nothing Then Return New COMException(sq.Errors(0).Message, SqlError)
         Return New COMException(ex.Message, Failed)
     End Function
 End Module

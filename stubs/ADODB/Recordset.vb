@@ -31,7 +31,7 @@ Public Class Recordset
 
     Public Property ActiveConnection As Object
         Get
-            Return If(mConn, mActive)
+            Return If(TypeOf mActive Is Connection OrElse mConn Is Nothing, mActive, mConn)
         End Get
         Set(value As Object)
             mActive = value
@@ -152,9 +152,7 @@ Public Class Recordset
     Public Sub Requery(Optional Options As Integer = -1)
         CheckOpen()
         If EditPending Then CancelUpdate()
-        Dim base = mBase
         Load(mConn, mSql, Nothing, Nothing, mConn.CommandTimeout)
-        mBase = base
     End Sub
 
     ' ---- position ----
