@@ -1,7 +1,7 @@
 #!/bin/bash
 # The suite's one entry point on Linux (Mono). See README.md.
-#   ./run.sh test                 build everything, then run every test project, each against a
-#                                 fresh SQL Server stand-in and working folder
+#   ./run.sh test [X.Tests ...]   build everything, then run every test project (or those named),
+#                                 each against a fresh SQL Server stand-in and working folder
 #   ./run.sh start <Program>      start a program (ZenvoNix, TortaRel, SYVABEXAdjustDsn, Syvabex,
 #                                 SYVABEXAdjustDsnClient, ValmeRio, InstallaDataBaseSyvabex, AddKeys)
 #   ./run.sh server               start the SQL Server stand-in if it is not running
@@ -106,6 +106,7 @@ test)
     status=0
     for proj in $(grep -o 'tests\\[^"]*\.Tests\.[a-z]*proj' "$ROOT/Suite.sln" | tr '\\' /); do
         dll=$ROOT/$(dirname "$proj")/bin/Debug/$(basename "${proj%.*}").dll
+        [ $# -le 1 ] || [[ " ${*:2} " == *" $(basename "$dll" .dll) "* ]] || continue
         w=$RUN/tests/$(basename "$dll" .dll)
         rm -rf "$w"; layout "$w"
         server "$w" "$w/sqldata"
