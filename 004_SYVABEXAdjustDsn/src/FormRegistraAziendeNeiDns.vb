@@ -376,7 +376,7 @@ L1:
         ' earlier.
         C_id = 0
         AccessProcessKill()
-        StampeBilanci1.CreaStampaSerieRegistrazionePdDataTransazione()
+        StampeBilanci1_14.CreaStampaSerieRegistrazionePdDataTransazione(1, 0, False, 0, 0, 0)
         CollegaTabelleLinked.RefreshLinks()
         Me.Close()
         Exit Sub
@@ -859,7 +859,7 @@ Multi:
         ScritturaTesto(Nomef, ConnRemota.Text)
         Nomef = "C:\coge\NomeServer.txt"
         ScritturaTesto(Nomef, TxtServer.Text)
-        CreaCoGeAzienda.CreaDBTempServer()
+        CreaDataBaseTemp.CreaDBTempServer()
         CaricaAziende()
 
         Dim rsAz As ADODB.Recordset = New ADODB.Recordset
@@ -986,7 +986,7 @@ Errori:
         ControllaDbAzienda = True
         Exit Function
 NoDB:
-        CreaCoGeAzienda.CreaDBTempServer()
+        CreaDataBaseTemp.CreaDBTempServer()
         ControllaDbAzienda = True
         On Error Resume Next
         Exit Function

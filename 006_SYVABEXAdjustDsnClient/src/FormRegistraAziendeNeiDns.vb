@@ -10,7 +10,11 @@ Friend Class FormRegistraAziendeNeiDns
     Dim ConnLocale As String
     Dim C_id As Double
 
-    Private Declare Unicode Function SQLConfigDataSourceW Lib "ODBCCP32.dll" (ByVal hwndParent As IntPtr, ByVal fRequest As RequestFlags, ByVal lpszDriver As String, ByVal lpszAttributes As String) As Boolean
+    ' Declared as in 004: under Mono a Declare passes its strings by reference as narrow text,
+    ' not as the UTF-16 that this entry point reads.
+    <DllImport("ODBCCP32.dll", CharSet:=CharSet.Unicode, SetLastError:=True)>
+    Private Shared Function SQLConfigDataSourceW(ByVal hwndParent As IntPtr, ByVal fRequest As RequestFlags, ByVal lpszDriver As String, ByVal lpszAttributes As String) As Boolean
+    End Function
 
     Private Enum RequestFlags As UShort
         ODBC_ADD_DSN = 1
@@ -180,7 +184,7 @@ errCMdUscirMagazzino:
                                 GestioneTxt.ScritturaTesto(Nome_File_Src, ServerLocale.Text)
 
                                 If IsNt(Appo_id) Then Exit Sub
-                                variabili.AccessProcessKill()
+                                AccessProcessKill()
                                 Apri_Sede(ApriDbSede.Id_Azienda)
                                 NomeContabilità = "Partitadoppia"
                                 Nome_Db = TxtDatabase.Text
@@ -274,7 +278,7 @@ errCMdUscirMagazzino:
                                     .Close()
                                 End With
                                 C_id = 0
-                                variabili.AccessProcessKill()
+                                AccessProcessKill()
                                 RefreshLinks()
                                 Me.Close()
                                 Exit Sub

@@ -36,6 +36,8 @@ Public Class Connection
             AccessFile = file
             Return
         End If
+        ' A string that names no server reaches none, as with the ODBC driver manager.
+        If Value(keys, "data source") = "" Then Throw AdoError.Create(AdoError.Failed, "[Microsoft][ODBC Driver Manager] Data source name not found and no default driver specified")
         Dim timeout = Value(keys, "commandtimeout")
         If timeout <> "" Then CommandTimeout = CInt(timeout)
         Dim c As New SqlConnection(ToSqlClient(keys))
