@@ -13,6 +13,8 @@ Friend Class Avvio
     End Sub
 
     Private Sub Avvio_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
+        ' The splash shows its message while the connection is made (Load runs before a form is shown).
+        Me.Show()
 
 
 

@@ -91,7 +91,7 @@ Uscita:
         Combo.DisplayMember = NomeDes
         Combo.ValueMember = NomeId
         cs.Close()
-        Combo.text = ""
+        Combo.SelectedIndex = -1
         Exit Sub
 fine:
     End Sub
@@ -115,7 +115,7 @@ fine:
         Combo.DisplayMember = "Descrizione"
         Combo.ValueMember = "IdPagamento"
         cs.Close()
-        Combo.text = ""
+        Combo.SelectedIndex = -1
 
     End Sub
     Public Sub CaricaCBProject(ByVal Combo As Object, ByVal Aperto As Boolean)
@@ -141,7 +141,7 @@ fine:
         Combo.DisplayMember = "titolobreve"
         Combo.ValueMember = "ID"
         cs.Close()
-        Combo.text = ""
+        Combo.SelectedIndex = -1
 
     End Sub
     Public Sub CaricaCBBLines(ByVal Combo As Object, ByVal C_Progetto As Double, ByVal Hq As Boolean, ByVal Alfa As Boolean)
@@ -171,7 +171,7 @@ fine:
         Combo.DisplayMember = "NomeConto"
         Combo.ValueMember = "IDConto"
         cs.Close()
-        Combo.text = ""
+        Combo.SelectedIndex = -1
 
     End Sub
     Public Sub CaricaCBGCoge(ByVal Combo As Object, ByVal Alfa As Boolean)
@@ -199,7 +199,7 @@ fine:
         Combo.DisplayMember = "NomeConto"
         Combo.ValueMember = "IDGruppo"
         cs.Close()
-        Combo.text = ""
+        Combo.SelectedIndex = -1
 
     End Sub
     Public Sub CaricaCBSedi(ByVal Combo)
@@ -221,7 +221,7 @@ fine:
         Combo.DisplayMember = "Città"
         Combo.ValueMember = "IDSede"
         cs.Close()
-        Combo.text = ""
+        Combo.SelectedIndex = -1
 
     End Sub
     Public Sub CaricaCBStati(ByVal Combo)
@@ -242,7 +242,7 @@ fine:
         Combo.DisplayMember = "DescStato"
         Combo.ValueMember = "IdStato"
         cs.Close()
-        Combo.text = ""
+        Combo.SelectedIndex = -1
 
     End Sub
     Public Sub CaricaCBValute(ByVal Combo)
@@ -264,7 +264,7 @@ fine:
         Combo.DisplayMember = "Descrizione"
         Combo.ValueMember = "ID"
         cs.Close()
-        Combo.text = ""
+        Combo.SelectedIndex = -1
 
     End Sub
     Public Sub CaricaCBValuteLoco(ByVal Combo As Object, ByVal C_sede As Double)
@@ -285,7 +285,7 @@ fine:
         Combo.DisplayMember = "Descrizione"
         Combo.ValueMember = "ID"
         cs.Close()
-        Combo.text = ""
+        Combo.SelectedIndex = -1
 
     End Sub
     Public Sub CaricaCBDonatore(ByVal Combo)
@@ -306,7 +306,7 @@ fine:
         Combo.DisplayMember = "Nome"
         Combo.ValueMember = "ID"
         cs.Close()
-        Combo.text = ""
+        Combo.SelectedIndex = -1
 
     End Sub
     Public Sub CaricaCBContatti(ByVal Combo)
@@ -327,7 +327,7 @@ fine:
         Combo.DisplayMember = "Nome"
         Combo.ValueMember = "ID"
         cs.Close()
-        Combo.text = ""
+        Combo.SelectedIndex = -1
 
     End Sub
     Public Sub CaricaCBBadge(ByVal Combo)
@@ -348,7 +348,7 @@ fine:
         Combo.DisplayMember = "Nome"
         Combo.ValueMember = "ID"
         cs.Close()
-        Combo.text = ""
+        Combo.SelectedIndex = -1
 
     End Sub
     Public Sub CaricaCBBeneficiari(ByVal Combo)
@@ -369,7 +369,7 @@ fine:
         Combo.DisplayMember = "Nome"
         Combo.ValueMember = "ID"
         cs.Close()
-        Combo.text = ""
+        Combo.SelectedIndex = -1
 
     End Sub
     Public Sub CaricaCBDonor(ByVal Combo)
@@ -390,7 +390,7 @@ fine:
         Combo.DisplayMember = "Nome"
         Combo.ValueMember = "ID"
         cs.Close()
-        Combo.text = ""
+        Combo.SelectedIndex = -1
 
     End Sub
     Public Sub CaricaCBClienti(ByVal Combo)
@@ -411,7 +411,7 @@ fine:
         Combo.DisplayMember = "Nome"
         Combo.ValueMember = "ID"
         cs.Close()
-        Combo.text = ""
+        Combo.SelectedIndex = -1
 
     End Sub
     Public Sub CaricaCBCreditori(ByVal Combo)
@@ -432,7 +432,7 @@ fine:
         Combo.DisplayMember = "Nome"
         Combo.ValueMember = "ID"
         cs.Close()
-        Combo.text = ""
+        Combo.SelectedIndex = -1
 
     End Sub
     Public Sub CaricaCBStaff(ByVal Combo)
@@ -453,7 +453,7 @@ fine:
         Combo.DisplayMember = "Nome"
         Combo.ValueMember = "ID"
         cs.Close()
-        Combo.text = ""
+        Combo.SelectedIndex = -1
 
     End Sub
     Public Sub CaricaCBSoci(ByVal Combo)
@@ -474,7 +474,7 @@ fine:
         Combo.DisplayMember = "Nome"
         Combo.ValueMember = "ID"
         cs.Close()
-        Combo.text = ""
+        Combo.SelectedIndex = -1
 
     End Sub
     Public Sub CaricaCBSADAperti(ByVal Combo)
@@ -495,7 +495,7 @@ fine:
         Combo.DisplayMember = "Nome"
         Combo.ValueMember = "ID"
         cs.Close()
-        Combo.text = ""
+        Combo.SelectedIndex = -1
 
     End Sub
     Public Sub CaricaCBSponsor(ByVal Combo)
@@ -516,7 +516,7 @@ fine:
         Combo.DisplayMember = "Nome"
         Combo.ValueMember = "ID"
         cs.Close()
-        Combo.text = ""
+        Combo.SelectedIndex = -1
 
     End Sub
     Public Sub CaricaCBLocalStaff(ByVal Combo)
@@ -537,7 +537,7 @@ fine:
         Combo.DisplayMember = "Nome"
         Combo.ValueMember = "ID"
         cs.Close()
-        Combo.text = ""
+        Combo.SelectedIndex = -1
 
     End Sub
     Public Sub CaricaCBT(ByVal Combo As Object, ByVal S_Query As String, ByVal NomeDes As String, ByVal NomeId As String, ByVal NomeDbT As String)
@@ -563,7 +563,7 @@ fine:
         Combo.DisplayMember = NomeDes
         Combo.ValueMember = NomeId
         cs.Close()
-        Combo.text = ""
+        Combo.SelectedIndex = -1
 
     End Sub
     Public Function CaricaValore(ByRef Sorgente As String, ByRef NomeCampo As String, ByRef Codice As String, ByRef Campo As Object) As String

@@ -119,7 +119,9 @@ ByVal Server_Name As String, ByVal NomedataB As String) As Boolean
 		DtInizio = "01/01/2023"
 		DtFine = "31/03/2023"
 
+#If Not TORTAREL Then
 		AggiornaApertura()
+#End If
 		Dim Na As String, Anc As Boolean, Aud As Boolean
 		On Error Resume Next
 

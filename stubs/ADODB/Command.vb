@@ -39,11 +39,17 @@ Public Class Command
                 Me.Parameters(i).Value = values.GetValue(i)
             Next
         End If
+        Dim rs As New Recordset
+        RecordsAffected = LoadInto(rs, cn)
+        Return rs
+    End Function
+
+    ''' <summary>Runs the command on cn into rs (Execute, and a Recordset opened on the command).</summary>
+    Friend Function LoadInto(rs As Recordset, cn As Connection) As Integer
         Dim proc = CommandType = CommandTypeEnum.adCmdStoredProc
         Dim names As New List(Of String)
         Dim sql = If(proc, CommandText, Placeholders(CommandText, Me.Parameters.Count, names))
-        Dim rs As New Recordset
-        RecordsAffected = rs.Load(cn, sql,
+        Return rs.Load(cn, sql,
             Sub(cmd)
                 If proc Then cmd.CommandType = Data.CommandType.StoredProcedure
                 For i = 0 To Me.Parameters.Count - 1
@@ -66,7 +72,6 @@ Public Class Command
                     If Me.Parameters(i).Direction <> ParameterDirectionEnum.adParamInput Then Me.Parameters(i).Value = cmd.Parameters(i).Value
                 Next
             End Sub, CommandTimeout)
-        Return rs
     End Function
 
     ''' <summary>Each ? outside quotes and brackets becomes @P1, @P2, ... in order.</summary>

@@ -16,6 +16,8 @@ Public Class Connection
 
     Friend Sql As SqlConnection
     Friend AccessFile As String
+    ''' <summary>The recordsets opened on it, which Close closes too.</summary>
+    Friend ReadOnly Recordsets As New List(Of WeakReference)
 
     Public ReadOnly Property State As Integer
         Get
@@ -52,6 +54,11 @@ Public Class Connection
 
     Public Sub Close()
         If State = ObjectStateEnum.adStateClosed Then Throw AdoError.Create(AdoError.ObjectClosed)
+        For Each w In Recordsets
+            Dim rs = TryCast(w.Target, Recordset)
+            If rs IsNot Nothing AndAlso rs.State = ObjectStateEnum.adStateOpen AndAlso rs.LoadedOn Is Me Then rs.Closed()
+        Next
+        Recordsets.Clear()
         AccessFile = Nothing
         If Sql IsNot Nothing Then Sql.Dispose()
         Sql = Nothing

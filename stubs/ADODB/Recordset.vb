@@ -14,6 +14,11 @@ Public Class Recordset
 
     Private mActive As Object
     Private mConn As Connection
+    Friend ReadOnly Property LoadedOn As Connection
+        Get
+            Return mConn
+        End Get
+    End Property
     Private mOpen As Boolean
     Private mTable As DataTable
     Private mNames As String()
@@ -71,6 +76,16 @@ Public Class Recordset
         If Given(ActiveConnection) Then mActive = ActiveConnection
         If CursorType <> CursorTypeEnum.adOpenUnspecified Then Me.CursorType = CursorType
         If LockType <> LockTypeEnum.adLockUnspecified Then Me.LockType = LockType
+        Dim command = TryCast(Me.Source, Command)
+        If command IsNot Nothing Then
+            ' A command brings its own connection and parameters.
+            If Not Given(mActive) Then mActive = command.ActiveConnection
+            Dim ccn = TryCast(mActive, Connection)
+            If ccn Is Nothing Then ccn = New Connection() : ccn.Open(CStr(mActive))
+            command.LoadInto(Me, ccn)
+            mBase = BaseTable(command.CommandText)
+            Exit Sub
+        End If
         Dim cn = TryCast(mActive, Connection)
         If cn Is Nothing Then
             If Not Given(mActive) Then Throw AdoError.Create(AdoError.BadArguments, "The connection cannot be used to perform this operation. It is either closed or invalid in this context.")
@@ -86,11 +101,16 @@ Public Class Recordset
             sql = "SELECT * FROM " & src
             mBase = src
         Else
-            Dim m = Regex.Match(src, "^\s*select\b.*?\bfrom\s+((?:\[[^\]]+\]|[\w#@$]+)(?:\s*\.\s*(?:\[[^\]]+\]|[\w#@$]*))*)", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
-            If m.Success Then mBase = m.Groups(1).Value
+            mBase = BaseTable(src)
         End If
         Load(cn, sql, Nothing, Nothing, cn.CommandTimeout)
     End Sub
+
+    ''' <summary>The table a SELECT reads first, where AddNew/Update/Delete write back.</summary>
+    Private Shared Function BaseTable(sql As String) As String
+        Dim m = Regex.Match(sql, "^\s*select\b.*?\bfrom\s+((?:\[[^\]]+\]|[\w#@$]+)(?:\s*\.\s*(?:\[[^\]]+\]|[\w#@$]*))*)", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
+        Return If(m.Success, m.Groups(1).Value, Nothing)
+    End Function
 
     Private Shared Function Given(o As Object) As Boolean
         Return o IsNot Nothing AndAlso Not TypeOf o Is Reflection.Missing AndAlso Not (TypeOf o Is String AndAlso CStr(o) = "")
@@ -100,6 +120,7 @@ Public Class Recordset
     ''' none); returns the rows the statements touched.</summary>
     Friend Function Load(cn As Connection, sql As String, setup As Action(Of SqlCommand), after As Action(Of SqlCommand), timeout As Integer) As Integer
         mConn = cn
+        cn.Recordsets.Add(New WeakReference(Me))
         mSql = sql
         mBaseCols = Nothing
         mIdentity = Nothing
@@ -142,6 +163,12 @@ Public Class Recordset
     Public Sub Close()
         If Not mOpen Then Throw AdoError.Create(AdoError.ObjectClosed)
         If EditPending Then Throw AdoError.Create(AdoError.NotAllowed, "Operation is not allowed in this context.")
+        Closed()
+    End Sub
+
+    ''' <summary>Closes it, its pending edit dropped (also when its connection closes, as in ADO).</summary>
+    Friend Sub Closed()
+        If EditPending Then CancelUpdate()
         mOpen = False
         mTable = Nothing
         mRows.Clear()
