@@ -433,7 +433,7 @@ L0:
             S_C_sql_ContatorePd = S_C_sql
 
             Percorso_db = NomeFolderTemp & "\" & rrcd1.Fields("npw_sql").Value
-            NomeDataBaseDati = rrcd1.Fields("npw_sql").Value
+            NomeDataBaseDati = "" & rrcd1.Fields("npw_sql").Value
             If IsNothing.IsNt(NomeDataBaseDati) Then NomeDataBaseDati = "npw_locale_sql.mdb"
 
             On Error Resume Next

@@ -13,7 +13,7 @@ Module ModuloNomeUtente
             i = i + 1
         Loop
         NomeUs = Space(255)
-        WNetGetUserA(Nothing, NomeUs, 255)
+        WNetGetUserA("", NomeUs, 255)
         ' Keeps the text before the first null character, which ends the name the API wrote into
         ' the buffer.
         NomeUtente = Left(NomeUs, InStr(NomeUs, vbNullChar) - 1)

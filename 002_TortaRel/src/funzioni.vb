@@ -232,7 +232,7 @@ eliminaRec:
             ' *** modifica marzo 2010 Nome utente di rete
             Dim ana, ana1 As String
             ana = Space$(255)
-            ana1 = vbNullString
+            ana1 = ""
             WNetGetUserA(ana1, ana, 255)
             ' The API fills a 255-character buffer, and the name ends at the first null character.
             ' A non-empty UserName takes precedence.

@@ -35,8 +35,8 @@ Module ModuloNomeUtente
         ' Set buffer lenght
         lBuffLen = 255
         ' Ottiene il valore ritornato
-        WNetGetUserA(vbNullString, sBuffer, lBuffLen)
-        ' vbNullString as the device asks for the current user; the name ends at the first null
+        WNetGetUserA("", sBuffer, lBuffLen)
+        ' An empty device name asks for the current user; the name ends at the first null
         ' character.
         NomeUtente = Left(sBuffer, InStr(sBuffer, vbNullChar) - 1)
 
