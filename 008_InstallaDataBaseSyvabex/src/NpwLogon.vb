@@ -4,7 +4,6 @@ Imports VB = Microsoft.VisualBasic
 Partial Friend Class NpwLogon
     Inherits System.Windows.Forms.Form
 
-    Private Sconnect As String
 
     Private Function CreateDSN(ByVal NomeDsn As String, Server_Name As String, ByVal NomedataB As String) As Boolean
         CreateDSN = False

@@ -6,13 +6,9 @@ Imports Microsoft.Win32
 Imports System.Data.SqlClient
 Imports System.Data.Odbc
 Imports System.Data.OleDb
-Partial Friend Class PrirenoLogon
+Partial Friend Class NpwLogon
 	Inherits System.Windows.Forms.Form
 
-	Public WithEvents DataGrid1 As System.Windows.Forms.DataGridView
-	Public WithEvents DataGrid2 As System.Windows.Forms.DataGridView
-	Public WithEvents TXTServerLocale As System.Windows.Forms.TextBox
-	Public WithEvents Cbo_Drivers As System.Windows.Forms.TextBox
 
 	Private Sub CmdOK_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOK.Enter
 		On Error Resume Next

@@ -2,7 +2,7 @@ Option Strict Off
 Option Explicit On
 Imports ADODB
 
-Partial Friend Class PrirenoLogon
+Partial Friend Class NpwLogon
 	Inherits System.Windows.Forms.Form
 	
 	''' <summary>

@@ -1,7 +1,7 @@
 Imports System.Runtime.InteropServices
 
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
-Partial Class PrirenoLogon
+Partial Friend Class NpwLogon
     Inherits System.Windows.Forms.Form
 
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -21,27 +21,6 @@ Partial Class PrirenoLogon
         MyBase.Dispose(Disposing)
     End Sub
 
-    'Richiesto da Progettazione Windows Form
-    Private components As System.ComponentModel.IContainer
-
-    Public ToolTip1 As ToolTip
-    Public WithEvents nomeFileMdb As TextBox
-    Public WithEvents nomeFileExe As TextBox
-    Public WithEvents cmdCancel As Button
-    Public WithEvents cmdOK As Button
-    Public WithEvents _lblStep3_1 As Label
-    Public WithEvents _lblStep3_0 As Label
-    Public WithEvents _lblStep3_6 As Label
-    Public CommonDialog1 As OpenFileDialog
-    Public WithEvents lblVersion As Label
-    Friend WithEvents Label1 As Label
-    Friend WithEvents Label2 As Label
-    Friend WithEvents TxtUID As TextBox
-    Friend WithEvents TxtPWD As TextBox
-    Friend WithEvents _lblStep3_4 As Label
-    Friend WithEvents _lblStep3_2 As Label
-    Friend WithEvents _lblStep3_3 As Label
-    Friend WithEvents lblStep3_5 As Label
 
     Private C_server As Double
     Private CompName As String
@@ -74,5 +53,4 @@ Partial Class PrirenoLogon
     Private Shared Function SQLConfigDataSourceW(ByVal hwndParent As IntPtr, ByVal fRequest As RequestFlags, ByVal lpszDriver As String, ByVal lpszAttributes As String) As Boolean
     End Function
 
-    Private Declare Ansi Function GetComputerName Lib "kernel32.dll" Alias "GetComputerNameA" (ByVal lpBuffer As String, ByRef nSize As Integer) As Integer
 End Class

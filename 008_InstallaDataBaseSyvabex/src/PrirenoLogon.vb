@@ -5,14 +5,9 @@ Imports ADODB
 Imports InstallaDataBaseSyvabex.ModuliUniversali
 
 
-Partial Friend Class PrirenoLogon
+Partial Friend Class NpwLogon
     Inherits System.Windows.Forms.Form
 
-	Public WithEvents Nome As System.Windows.Forms.TextBox
-	Public WithEvents newDatabase As System.Windows.Forms.TextBox
-	Public WithEvents TXTServer As System.Windows.Forms.TextBox
-	Public WithEvents DcServer As System.Windows.Forms.ComboBox
-	Public WithEvents Label3 As System.Windows.Forms.Label
 
 	' Server. Questo parametro indica il server "LOCALE" o "REMOTO".
 
@@ -396,8 +391,8 @@ FirstCreation:
         If rrcd1.EOF = True Then
             rrcd1.AddNew()
             ' Only new rows get the default mdb names. An existing row keeps its own.
-            rrcd1.Fields("prireno_access").Value = "prireno_locale_sql.mdb"
-            rrcd1.Fields("prireno_sql").Value = "prireno_locale_sql.mdb"
+            rrcd1.Fields("npw_access").Value = "prireno_locale_sql.mdb"
+            rrcd1.Fields("npw_sql").Value = "prireno_locale_sql.mdb"
         Else
             rrcd1.MoveFirst()
 
@@ -496,8 +491,8 @@ PortaTmp:
                 If .EOF = True Then
 
                     .AddNew()
-                    rrcd1.Fields("prireno_access").Value = "Prireno_locale_sql.mdb"
-                    rrcd1.Fields("prireno_sql").Value = "Prireno_locale_sql.mdb"
+                    rrcd1.Fields("npw_access").Value = "Prireno_locale_sql.mdb"
+                    rrcd1.Fields("npw_sql").Value = "Prireno_locale_sql.mdb"
 
                 End If
 

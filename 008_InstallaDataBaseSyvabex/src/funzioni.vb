@@ -15,4 +15,49 @@ Module funzioni
         Next
         Return False
     End Function
+    ''' <summary>
+    ''' Left-pads with Car up to Len characters. For example, 42, 5, "0" gives "00042". From 1000000
+    ''' upward N4 stays 0, so all Len pad characters are prepended.
+    ''' </summary>
+    Function FormatIntZero(ByVal N As Double, ByVal Len As Integer, ByVal Car As String) As String
+        Dim N1 As String = Car
+        If Not IsNumeric(N) Then
+
+        Else
+            Dim N2 As Integer = 0
+            Dim N3 As String = ""
+            Dim N4 As Integer = 0
+
+            For i = 0 To Len - 1
+                N3 = N3 & Car
+            Next
+
+            N2 = CInt(N)
+
+            Select Case N2
+                Case Is < 10
+                    N4 = 1
+                Case Is < 100
+                    N4 = 2
+                Case Is < 1000
+                    N4 = 3
+                Case Is < 10000
+                    N4 = 4
+                Case Is < 100000
+                    N4 = 5
+                Case Is < 1000000
+                    N4 = 6
+            End Select
+
+            ' When there are more digits than Len, one pad character is still kept.
+            If N4 > Len Then
+                N4 = Len - 1
+            End If
+            N3 = Left(N3, Len - N4) & N2
+            N1 = N3
+        End If
+
+        FormatIntZero = N1
+
+    End Function
 End Module

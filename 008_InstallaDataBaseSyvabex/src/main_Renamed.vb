@@ -13,6 +13,7 @@ Friend Class main_Renamed
         Database_in_sql = True
         On Error Resume Next
         On Error Resume Next
+        Fso = CreateObject("Scripting.FileSystemObject")
 
 rit:    Dim NomeCartella As String
 

@@ -19,6 +19,7 @@ Module variabili
     Public Data_fattura As Date
     Public Copia_dati As Boolean
     Public comodo_uid As String
+    Public IdSource As Long
     Public pathNAME As String
     Public Sub Azzera_Variabili()
         On Error Resume Next

@@ -46,6 +46,8 @@ Public Class Connection
         Try
             c.Open()
         Catch ex As Exception
+            ' A failed open must not stay in SqlClient's pool: ADO would try again at once.
+            SqlConnection.ClearPool(c)
             c.Dispose()
             Throw AdoError.From(ex)
         End Try
