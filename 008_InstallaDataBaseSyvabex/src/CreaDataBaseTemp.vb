@@ -905,8 +905,8 @@ ALTER DATABASE [CogeDatiAzienda] SET MULTI_USER"
 
 
             Stringa = Leggi_Server()
-            ' The statements below run on cn_temp as left by Apri_ServerTemp(trovato).
-            Apri_ServerTemp(trovato)
+            ' The statements below run on cn_temp as left by Apri_ServerTemp, on the shared server.
+            Apri_ServerTemp(ConnTempServerRemoto)
 
             sql = "IF  not EXISTS (SELECT * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[IndirizziServers]') AND type in (N'U'))"
             sql = sql & " create table IndirizziServers  ("
@@ -928,7 +928,6 @@ ALTER DATABASE [CogeDatiAzienda] SET MULTI_USER"
             sql = sql & ")"
 
             cn_temp.Execute(sql)
-            cn_temp.Close()
         End If
 
         cn_temp.Close()

@@ -11,7 +11,7 @@ Module ModuloNomeUtente
         Loop While i <= 253
         ' Buffer the API writes into; its size must match nLrgBfr.
         NomeUtente1 = Space(255)
-        cVar = Nothing
+        cVar = ""
         nLrgBfr = 255
         WNetGetUserA(cVar, NomeUtente1, nLrgBfr)
         ' Keeps the name up to the terminating Chr(0).
