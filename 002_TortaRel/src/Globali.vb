@@ -306,10 +306,10 @@ Module Globali
 
 
         ' Only columns present at call time get this colour, and with no columns the loop body
-        ' never runs. The counter is a member of variabili rather than a local, so it is left
-        ' equal to ColumnCount afterwards.
-        For variabili.i = 0 To dataGridView1.ColumnCount - 1
-            dataGridView1.Columns(variabili.i).DefaultCellStyle.BackColor = Color.LightYellow
+        ' never runs. The counter is the program's shared module counter i rather than a local, so
+        ' it is left equal to ColumnCount afterwards.
+        For i = 0 To dataGridView1.ColumnCount - 1
+            dataGridView1.Columns(i).DefaultCellStyle.BackColor = Color.LightYellow
         Next
     End Sub
 

@@ -49,13 +49,13 @@ PROVADIDATA2:
         C_Sede = Me.DataSede.SelectedValue
         DataSede.Text = DataSede.SelectedItem.ToString
 
-        If IsNothing(C_Sede) = False Then
+        If IsNt(C_Sede) = False Then
             Me.Command73.Focus()
         End If
     End Sub
     Private Sub CaricaCoord()
         Dim Risposta As Boolean
-        Risposta = IsNothing(C_Coord)
+        Risposta = IsNt(C_Coord)
         If Risposta = True Then C_Coord = 0
 
         sql = "SELECT  "
@@ -73,9 +73,9 @@ PROVADIDATA2:
     End Sub
     Private Sub CaricaSedi()
         Dim Risposta As Boolean
-        Risposta = IsNothing(C_Sede)
+        Risposta = IsNt(C_Sede)
         If Risposta = True Then C_Sede = 0
-        Risposta = IsNothing(C_Progetto)
+        Risposta = IsNt(C_Progetto)
         If Risposta = True Then C_Progetto = 0
 
         sql = "SELECT  "
@@ -94,13 +94,13 @@ PROVADIDATA2:
     Private Sub DataSede_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DataSede.Enter
         Dim Risposta As Boolean
 
-        Risposta = IsNothing(C_Progetto)
+        Risposta = IsNt(C_Progetto)
         If Risposta = True Then C_Progetto = 0
 
-        Risposta = IsNothing(C_Sede)
+        Risposta = IsNt(C_Sede)
         If Risposta = True Then C_Sede = 0
 
-        Risposta = IsNothing(C_Progetto)
+        Risposta = IsNt(C_Progetto)
         If Risposta = False Then
             DataSede.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
             DataSede.Enabled = True
@@ -120,7 +120,7 @@ PROVADIDATA2:
         ' office is set.
         If KeyAscii = 13 Then
             eventArgs.Handled = True
-            If IsNothing(C_Sede) = False Then
+            If IsNt(C_Sede) = False Then
                 DataSede.Text = CaricaValore("elencosedi", "città", "idsede", C_Sede)
                 Me.Command73.Focus()
             End If
@@ -150,7 +150,7 @@ PROVADIDATA2:
         On Error Resume Next
         DcAreaBil.Text = ""
 
-        Risposta = IsNothing(Id_Area)
+        Risposta = IsNt(Id_Area)
 
         If Risposta = False Then
             DcAreaBil.Text = CaricaValore("AreeBilanci", "Descrizione", "IdAreaBil", Id_Area)

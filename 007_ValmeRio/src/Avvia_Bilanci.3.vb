@@ -19,7 +19,6 @@ Partial Friend Class Avvia_Bilanci
     Public WithEvents Button11 As System.Windows.Forms.Button
     Public WithEvents CheckCD As System.Windows.Forms.CheckBox
     Public WithEvents Label13 As System.Windows.Forms.Label
-    Private WithEvents ShowAllLabel As System.Windows.Forms.ToolStripStatusLabel
 #End Region
 
     ''' <summary>

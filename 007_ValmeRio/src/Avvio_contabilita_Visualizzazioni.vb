@@ -142,7 +142,7 @@ Friend Class Avvio_contabilita_Visualizzazioni
         ' Centres the heading on the screen's working area, not on this 594-pixel form, so the
         ' 1315-pixel label's left edge goes negative on narrow screens. Example: a 1920-pixel
         ' working area gives 960 - 657.5 = 302.5.
-        Label21.Left = my_screen.WorkingArea.Width / 2 - Label21.Width / 2
+        Label21.Left = My.Computer.Screen.WorkingArea.Width / 2 - Label21.Width / 2
         On Error Resume Next
 
 

@@ -9,32 +9,12 @@ Partial Friend Class BustePagaHQ
     Inherits System.Windows.Forms.Form
 
 #Region "Codice generato da Progettazione Windows Form "
-	Public WithEvents BPNDataBusta As System.Windows.Forms.TextBox
-	Public WithEvents BPNData As System.Windows.Forms.TextBox
-	Public WithEvents BPNDcProgetto As System.Windows.Forms.ComboBox
-	Public WithEvents BPNComboSede As System.Windows.Forms.ComboBox
-	Public WithEvents BPNField As System.Windows.Forms.ComboBox
-	Public WithEvents BPNOption10 As System.Windows.Forms.RadioButton
-	Public WithEvents BPNOption11 As System.Windows.Forms.RadioButton
-	Public WithEvents BPNOption12 As System.Windows.Forms.RadioButton
-	Public WithEvents BPNDcValuta As System.Windows.Forms.ComboBox
-	Public WithEvents BPNDCBItem As System.Windows.Forms.ComboBox
-	Public WithEvents Button2 As System.Windows.Forms.Button
-	Public WithEvents CheckFC As System.Windows.Forms.CheckBox
-	Public WithEvents Descrizione As System.Windows.Forms.TextBox
-	Public WithEvents DcCreditore As System.Windows.Forms.ComboBox
-	Public WithEvents CheckLoco As System.Windows.Forms.CheckBox
-	Public WithEvents DcStati As System.Windows.Forms.ComboBox
 #End Region
 
 	''' <summary>
 	''' These hold ids as Double. The code writes 0 to clear a selection, as on Delete and after a
 	''' line is saved.
 	''' </summary>
-	Private C_Conto As Double
-	Private C_ProgettoRendiconto As Double
-	Private C_riga As Double
-	Private C_Stato As Double
 
     Private Sub BPNDCBItem_KeyUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles BPNDCBItem.KeyUp
         Select Case e.KeyValue

@@ -3,8 +3,11 @@ Imports System.Data.SqlClient
 
 
 Partial Friend Module CreaTabelle_14
+    ' The database the tables are made in; Blocco1 reopens it after a failed statement.
+    Private CogeDb As String
 
     Public Sub Sp_CreaTabelle(ByRef newDatabase As String)
+        CogeDb = newDatabase
         On Error GoTo Errore
         Blocco1()
         Blocco2()

@@ -2,7 +2,7 @@ Imports ADODB
 Imports ADODB.CursorTypeEnum
 Imports ADODB.LockTypeEnum
 
-Module CalcolaScadenze
+Partial Module CalcolaScadenze
 
     Private IDPagamento As Double
     Public DataPagamento() As Date

@@ -1,13 +1,10 @@
-Module CalcolaScadenze
+Partial Module CalcolaScadenze
 
-    Private IDPagamento As Double
     Public ImportoDebito As Decimal
     Private NomeTabella As String
     Private NomeTabellaPagamento As String
-    Public ImportoPagamento() As Decimal
 
     Public TabRate As String
-    Public rcTemp As ADODB.Recordset
     Public Sub PuliziaScadenziari()
         ' Any failing statement is skipped and the next one runs, so one bad query does not stop
         ' the rest of the cleanup.

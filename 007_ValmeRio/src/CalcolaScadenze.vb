@@ -4,9 +4,8 @@ Imports ADODB
 ''' table is dropped and then created again, so every existing row is lost and no transaction groups
 ''' the steps.
 ''' </summary>
-Module CalcolaScadenze
+Partial Module CalcolaScadenze
 
-    Private IDPagamento As Double
 
     Private Giorno As Double
     Private Giorno1 As Double
@@ -17,26 +16,16 @@ Module CalcolaScadenze
     Private mese3 As Double
     Private C_Contatto As Double
 
-    Public ImportoDebito As Decimal
     Public ImportoDebitoVal As Decimal
     Private Id_Pagamento As Double
 
-    Private NomeTabella As String
-    Private NomeTabellaPagamento As String
-    Public DataPagamento() As Date
-    Public ImportoPagamento() As Decimal
-    Private Controllo As Boolean
-    Private sqlS As String
     Private NumeroRate As Double
     Private ProgressivoPagato As Double
     Private ProgressivoPagatoVal As Double
     Private ImportoRata As Decimal
     Private ImportoRataVal As Decimal
-    Private DataEmissione As Date
 
-    Private id As Double
 
-    Public TabRate As String
 
     Public rcTemp As New ADODB.Recordset
     Private rrcdScadenza As New ADODB.Recordset

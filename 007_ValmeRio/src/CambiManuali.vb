@@ -168,9 +168,9 @@ Trappola:
         ' the filters appended below restrict the outer update, not the subquery.
         sql = "update     partitadoppia set definito = 1 where exists (select definito from partitadoppia PP"
         sql = sql & vbCrLf & " where numerotransazione = partitadoppia.numerotransazione and idsede= partitadoppia.idsede and (definito = -1 OR  definito = 1))"
-        ' The project filter is added only when Nt reports C_Progetto as not empty. Otherwise rows
+        ' The project filter is added only when IsNt reports C_Progetto as not empty. Otherwise rows
         ' of every project are updated.
-        If Nt(C_Progetto) = False Then
+        If IsNt(C_Progetto) = False Then
             sql = sql & vbCrLf & " and  "
             sql = sql & vbCrLf & " idprogettorendiconto = " & C_Progetto & ""
         End If
@@ -188,7 +188,7 @@ Trappola:
         Dim Jtasso As Decimal = 1
         ' The lookup is skipped only when both keys are empty. If only one is empty, the query
         ' still runs.
-        If Nt(N_transizione) And Nt(Sede_Passaggio) Then
+        If IsNt(N_transizione) And IsNt(Sede_Passaggio) Then
             F_Tasso = Jtasso
             Exit Function
         End If
@@ -197,7 +197,7 @@ Trappola:
             .Open("select * from partitadoppia where numerotransazione = " & N_transizione & " and idsede = " & Sede_Passaggio, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
             If Not .EOF Then
                 ' Only the first matching row is read. No row or an empty TassoCambio yields 1.
-                If Nt(.Fields("TassoCambio").Value) = False Then Jtasso = .Fields("TassoCambio").Value
+                If IsNt(.Fields("TassoCambio").Value) = False Then Jtasso = .Fields("TassoCambio").Value
             End If
             .Close()
         End With
@@ -225,8 +225,8 @@ Trappola:
         Passo_attuale = 0
         ' The entered rate is inverted before it is applied. For example, Tasso 1.25 becomes 0.8.
         ' An empty Tasso leaves Jtasso at 0, which the next line replaces with 1.
-        If Nt(Tasso) = False Then Jtasso = 1 / Tasso
-        If Nt(Jtasso) Then Jtasso = 1
+        If IsNt(Tasso) = False Then Jtasso = 1 / Tasso
+        If IsNt(Jtasso) Then Jtasso = 1
 
         On Error GoTo errore_cambi_mpa_buon   'attento che se muore qui non esce piu'
         Call ApplicaTassoCalcolatoX(Id_Progetto, Jtasso, C_Valuta, DataInizio, DataFine, DataF, Option5, DataInizio, DataFine, C_ValR)
@@ -256,7 +256,7 @@ errore_cambi_mpa_buon:
         On Error GoTo errore_CambiMPManuale
         rrcd0.Open("select * from progetti where id = " & Id_Progetto, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         ' A NULL InfoEuro is written back as 0 on the project record, so later reads find a value.
-        If Nt(rrcd0.Fields("InfoEuro").Value) = False Then
+        If IsNt(rrcd0.Fields("InfoEuro").Value) = False Then
             InfoEuro = rrcd0.Fields("InfoEuro").Value
         Else
             rrcd0.Fields("InfoEuro").Value = 0
@@ -267,7 +267,7 @@ errore_cambi_mpa_buon:
         Data_I = rrcd0.Fields("IdDateStart").Value
         Data_F = rrcd0.Fields("IdDateProroga").Value
         Dim wUltimaDataReport As Date
-        If Nt(rrcd0.Fields("IdDataBilancio").Value) = False Then
+        If IsNt(rrcd0.Fields("IdDataBilancio").Value) = False Then
             wUltimaDataReport = rrcd0.Fields("IdDataBilancio").Value
             ' DataDef is only ever moved forward, to the balance date when that date is later.
             If DataDef < wUltimaDataReport Then DataDef = rrcd0.Fields("IdDataBilancio").Value

@@ -1034,24 +1034,5 @@ Fine:
 Fine:
         Resume Next
     End Function
-    Function StringaCaricaValute(Optional ByRef C_Sede As Double = 0) As String
-        Dim Stringa As String
-        Stringa = "select valute.id, valute.descrizione from "
-
-        If C_Sede > 1 Then
-            Stringa = Stringa & " valute left join valuteloco on valuteloco.id=valute.id"
-            Stringa = Stringa & " where"
-            Stringa = Stringa & " valuteloco.idsede = " & C_Sede
-            Stringa = Stringa & " or valute.id = 1001"
-            Stringa = Stringa & " group by valute.id, valute.descrizione"
-            Stringa = Stringa & " order by valute.descrizione"
-        Else
-            Stringa = Stringa & " valute "
-            Stringa = Stringa & " order by valute.descrizione"
-
-        End If
-
-        StringaCaricaValute = Stringa
-    End Function
 
 End Module

@@ -904,7 +904,7 @@ errore_:
 	''' is empty.
 	''' </summary>
 	Private Sub ContabilizzaPdSedeMe_FormClosing(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-		If IsNothing(DataGrid2) Then Exit Sub
+		If Information.IsNothing(DataGrid2) Then Exit Sub
 		Dim Nr_Righe_Griglia As Integer
 		Nr_Righe_Griglia = DataGrid2.RowCount
 		If Nr_Righe_Griglia <= 0 Then Exit Sub

@@ -1,6 +1,6 @@
 Imports ADODB
 
-Module CreaTabelle_14
+Partial Module CreaTabelle_14
 
 
     ''' <summary>

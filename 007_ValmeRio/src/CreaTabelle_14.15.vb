@@ -1,4 +1,4 @@
-Module CreaTabelle_14
+Partial Module CreaTabelle_14
 
     ''' <summary>
     ''' Held at module level so the Errore handler can log whichever statement was running when a

@@ -8,7 +8,7 @@ Partial Module CreaViewes_14
         sql = "Create table Version (id int null, Version int not null default 1 )"
         EseguiSqlCommTmp(sql)
         With rrcd1
-            .Open("select * from Version where id = 1", cn_temp, adOpenKeyset, adLockPessimistic)
+            .Open("select * from Version where id = 1", cn_temp, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             ' Seed version 3 only when no row with id 1 exists.
             If .EOF Then
                 .AddNew()
@@ -33,7 +33,7 @@ Partial Module CreaViewes_14
         ' If BilancioHQ cannot be opened, control jumps to L1 and the balance-sheet queries are
         ' created; otherwise the sub exits without recreating them.
         On Error GoTo L1
-        rrcd1.Open("Select TOP 1 * from BilancioHQ", cn, adOpenKeyset, adLockPessimistic)
+        rrcd1.Open("Select TOP 1 * from BilancioHQ", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         On Error Resume Next
         rrcd1.Close()
         Exit Sub

@@ -80,7 +80,7 @@ Module Funzioni_Tassi_Di_cambio
     ''' Monthly cross rate: 1 / rate of idValutaP, times the rate of the report currency, both from
     ''' TassoInforEuro for DataMov. Example: rates 1.1 and 1.3 give 0.909091 × 1.3 = 1.1818183.
     ''' </summary>
-    Public Function F_TassoRend(ByRef idValutaP As String, ByRef DataMov, ByRef C_Progetto) As Double
+    Public Function F_TassoRend(ByRef idValutaP As String, ByRef DataMov As Object, ByRef C_Progetto As Object) As Double
         F_TassoRend = 1
         ' idValutaP is ByRef, so a numeric code passed in is replaced in the caller by its ISO
         ' code.
@@ -133,7 +133,7 @@ errori:
     ''' Computes the same cross rate as F_TassoRend, but from the CambiUn series, with usd* as the
     ''' currency fixed at 1.
     ''' </summary>
-    Public Function F_TassoRendUn(ByRef idValutaP As String, ByRef DataMov, ByRef C_Progetto) As Double
+    Public Function F_TassoRendUn(ByRef idValutaP As String, ByRef DataMov As Object, ByRef C_Progetto As Object) As Double
         F_TassoRendUn = 1
         If IsNumeric(idValutaP) Then
             Dim cc_valuta As Double = idValutaP
@@ -169,7 +169,7 @@ errori:
     End Function
 
 
-    Public Function F_TassoRendiconto(ByRef IsoValuta As String, ByRef DataMov, ByRef C_Progetto) As Double
+    Public Function F_TassoRendiconto(ByRef IsoValuta As String, ByRef DataMov As Object, ByRef C_Progetto As Object) As Double
         Dim Rs As Recordset = New Recordset
         F_TassoRendiconto = 1
         If IsNt(IsoValuta) Then Exit Function
@@ -193,7 +193,7 @@ errori:
         End If
     End Function
 
-    Public Function F_TassoMedioRendiconto(ByRef IsoValuta As String, ByRef DataMov, ByRef C_Progetto) As Double
+    Public Function F_TassoMedioRendiconto(ByRef IsoValuta As String, ByRef DataMov As Object, ByRef C_Progetto As Object) As Double
         Dim Rs As Recordset = New Recordset
         F_TassoMedioRendiconto = 1
         If IsNt(IsoValuta) Then Exit Function
@@ -215,7 +215,7 @@ errori:
     ''' <summary>
     ''' Always reads CambiInfoEuro, whatever F_UsaUic returns.
     ''' </summary>
-    Public Function F_TassoInforEuroDiffCambi(ByRef IsoValuta As String, ByRef DataMov) As Double
+    Public Function F_TassoInforEuroDiffCambi(ByRef IsoValuta As String, ByRef DataMov As Object) As Double
         Dim Rs As Recordset = New Recordset
         F_TassoInforEuroDiffCambi = 1
         Select Case IsoValuta
@@ -292,7 +292,7 @@ errori:
 
     End Function
 
-    Public Function TassoMedioInforEuro(ByRef IsoValuta As String, ByRef DataInizio, ByRef DataFine) As Double
+    Public Function TassoMedioInforEuro(ByRef IsoValuta As String, ByRef DataInizio As Object, ByRef DataFine As Object) As Double
         Dim Rs As Recordset = New Recordset
         TassoMedioInforEuro = 1
         Select Case IsoValuta
@@ -337,7 +337,7 @@ errori:
 
     End Function
 
-    Public Function F_TassoIsoStatoIE(ByRef idValutaP As String, ByRef DataMov, ByRef C_Valuta) As Double
+    Public Function F_TassoIsoStatoIE(ByRef idValutaP As String, ByRef DataMov As Object, ByRef C_Valuta As Object) As Double
         F_TassoIsoStatoIE = 1
         If IsNumeric(idValutaP) Then
             Dim cc_valuta As Double = idValutaP
@@ -408,7 +408,7 @@ errori:
 
     End Function
 
-    Public Function F_TassoIsoBI(ByRef idValutaP As String, ByRef DataMov, ByRef C_Valuta As Double) As Double
+    Public Function F_TassoIsoBI(ByRef idValutaP As String, ByRef DataMov As Object, ByRef C_Valuta As Double) As Double
         F_TassoIsoBI = 1
         If IsNumeric(idValutaP) Then
             Dim cc_valuta As Double = idValutaP
@@ -442,7 +442,7 @@ errori:
         End Select
     End Function
 
-    Public Function F_TassoIsoUn(ByRef idValutaP As String, ByRef DataMov, ByRef C_Valuta) As Double
+    Public Function F_TassoIsoUn(ByRef idValutaP As String, ByRef DataMov As Object, ByRef C_Valuta As Object) As Double
         F_TassoIsoUn = 1
         If IsNumeric(idValutaP) Then
             Dim cc_valuta As Double = idValutaP
@@ -486,7 +486,7 @@ errori:
     ''' data_report's month. It returns 1 for eur, for code "1001", for an invalid date or when no
     ''' row is found.
     ''' </summary>
-    Public Function TassoInforEuro(ByRef IsoValuta As String, ByRef data_report) As Double
+    Public Function TassoInforEuro(ByRef IsoValuta As String, ByRef data_report As Object) As Double
         Dim Rs As Recordset = New Recordset
         TassoInforEuro = 1
         Select Case IsoValuta
@@ -537,7 +537,7 @@ errori:
         End Select
     End Function
 
-    Public Function TassoUn(ByRef IsoValuta As String, ByRef data_report) As Double
+    Public Function TassoUn(ByRef IsoValuta As String, ByRef data_report As Object) As Double
         Dim Rs As Recordset = New Recordset
         TassoUn = 1
         Select Case IsoValuta
@@ -577,7 +577,7 @@ errori:
         End Select
     End Function
 
-    Public Function F_TassoInforEuroP(ByRef IsoValuta As String, ByRef Mese, ByRef Anno) As Double
+    Public Function F_TassoInforEuroP(ByRef IsoValuta As String, ByRef Mese As Object, ByRef Anno As Object) As Double
         Dim Rs As Recordset = New Recordset
         F_TassoInforEuroP = 1
         If LCase(IsoValuta) Like "eur*" Then Exit Function
@@ -621,7 +621,7 @@ errori:
         F_TassoInforEuroP = tasso
     End Function
 
-    Public Function F_TassoMedioInforEuro(ByRef IsoValuta As String, ByRef data_report) As Double
+    Public Function F_TassoMedioInforEuro(ByRef IsoValuta As String, ByRef data_report As Object) As Double
         Dim Rs As Recordset = New Recordset
         F_TassoMedioInforEuro = 1
         ' There is no eur shortcut here, so eur codes are queried like any other.
@@ -693,7 +693,7 @@ errori:
         Rs.Close()
     End Function
 
-    Public Function TassoUIC(ByRef IsoValuta As String, ByRef data_report) As Double
+    Public Function TassoUIC(ByRef IsoValuta As String, ByRef data_report As Object) As Double
         Dim Rs As Recordset = New Recordset
         TassoUIC = 1
         If IsDate(data_report) = False Or IsNt(data_report) Then Exit Function
@@ -828,7 +828,7 @@ errori:
         End If
     End Function
 
-    Public Function F_CambioMaxDataInforEuro(ByRef importo As Double, ByRef Anno, ByRef IsoValuta As String) As Double
+    Public Function F_CambioMaxDataInforEuro(ByRef importo As Double, ByRef Anno As Object, ByRef IsoValuta As String) As Double
         F_CambioMaxDataInforEuro = 1
         If IsNt(Anno) Then Exit Function
         If IsNt(IsoValuta) Then Exit Function
@@ -869,7 +869,7 @@ errori:
         End If
     End Function
 
-    Public Function F_CambioMedioInforEuro(ByRef Anno, ByRef IsoValuta As String) As Double
+    Public Function F_CambioMedioInforEuro(ByRef Anno As Object, ByRef IsoValuta As String) As Double
         F_CambioMedioInforEuro = 1
         If IsNt(Anno) Then Exit Function
         If IsNt(IsoValuta) Then Exit Function

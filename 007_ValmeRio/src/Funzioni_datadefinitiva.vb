@@ -913,44 +913,6 @@ Module Funzioni_datadefinitiva
         End If
 
     End Function
-    ''' <summary>
-    ''' DataNota is ByRef. When it is earlier than the year's stored date it is moved to that date
-    ''' and True is returned.
-    ''' </summary>
-    Function ControllaDataNotaDebito(ByRef DataNota As Date) As Boolean
-        On Error GoTo 100
-        Dim xAnno As Integer
-        ControllaDataNotaDebito = False
-        Err.Clear()
-        On Error GoTo 100
-        xAnno = Year(DataNota)
-        rrcd30.Open("select * from contatoreND where anno =" & xAnno, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
-        If rrcd30.EOF Then
-            rrcd30.AddNew()
-            rrcd30.Fields("Anno").Value = Year(DataNota)
-            rrcd30.Fields("Contatore").Value = 0
-            rrcd30.Fields("Descrizione").Value = "Note di Debito"
-            rrcd30.Update()
-        Else
-            If Not IsNothing.isNt(rrcd30.Fields("iddate").Value) Then
-                Dim datanot As Date
-                datanot = rrcd30.Fields("iddate").Value
-                If DataNota < datanot Then
-                    ControllaDataNotaDebito = True
-                    DataNota = rrcd30.Fields("iddate").Value
-                    rrcd30.Close()
-                    Exit Function
-                End If
-            End If
-        End If
-        rrcd30.Close()
-
-        Exit Function
-100:
-        MsgBox(Err.Description)
-        Resume Next
-
-    End Function
 
     Public Sub UserPdMemory(ByVal C_sede As Double, ByVal N_trans1 As Double, ByVal N_Trans2 As Double, ByVal Changing As Boolean)
         Dim DataIns As Date

@@ -1,7 +1,6 @@
 Imports ADODB.Recordset
 Imports VB = Microsoft.VisualBasic
 Imports System
-Imports System.Windows.Forms
 Imports ADODB
 Imports System.Data.Sql
 Imports System.Data

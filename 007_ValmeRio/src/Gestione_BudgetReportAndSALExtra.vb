@@ -17,10 +17,6 @@ Imports System.Management
     ''' These DataTables are WithEvents, so row and column events can use Handles clauses like the
     ''' controls do.
     ''' </summary>
-    Friend WithEvents Elenco As System.Data.DataTable
-    Friend WithEvents Elenco3 As System.Data.DataTable
-    Friend WithEvents RiepilogoProgetto As System.Data.DataTable
-    Friend WithEvents Tassi As System.Data.DataTable
     Friend WithEvents Label28 As System.Windows.Forms.Label
     ''' <summary>
     ''' The dialogs are Public and not WithEvents. Handles clauses cannot bind to them, so event
@@ -41,7 +37,6 @@ Imports System.Management
     ''' Values left by one operation are still there for the next unless they are reset.
     ''' </summary>
     Dim Anno, AnnoF As Integer
-    Friend WithEvents ShowAllLabel As System.Windows.Forms.ToolStripStatusLabel
     ' riempimento DataGrid1
     Dim PosDgv1, PosStart1 As Integer
     ''' <summary>

@@ -18,7 +18,6 @@ Partial Friend Class Gestione_PrevisionaleAnno
     Public WithEvents lbl1 As System.Windows.Forms.Label
     Public WithEvents DcBitemOng As System.Windows.Forms.ComboBox
     Public WithEvents Label10 As System.Windows.Forms.Label
-    Private WithEvents ShowAllLabel As ToolStripStatusLabel
 
     Private Sub Gestione_PrevisionaleAnno_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
         TraduciFormGestione_PrevisionaleAnno()

@@ -3,7 +3,6 @@ Imports VB = Microsoft.VisualBasic
 Partial Friend Class Gestione_PrevisionaleAnno
     Inherits System.Windows.Forms.Form
 
-    Public WithEvents DAttività As DataTable
 
     Private Sub Ridimensiona()
         ' Errors while the query text is built are skipped until the handler is set below.

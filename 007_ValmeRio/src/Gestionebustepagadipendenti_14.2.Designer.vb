@@ -19,7 +19,6 @@ Partial Class Gestionebustepagadipendenti_14
     Public WithEvents Label9 As System.Windows.Forms.Label
     Public WithEvents Frame1 As GroupBox
     Public WithEvents Databusta As System.Windows.Forms.TextBox
-    Public WithEvents Elenco As System.Data.DataTable
     Public WithEvents DataCombo1 As System.Windows.Forms.ComboBox
     Public WithEvents DcProgetto As System.Windows.Forms.ComboBox
     Public WithEvents ComboSedeAmm As System.Windows.Forms.ComboBox

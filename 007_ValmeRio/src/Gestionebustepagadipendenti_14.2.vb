@@ -16,7 +16,6 @@ Partial Friend Class Gestionebustepagadipendenti_14
 	Public WithEvents Label22 As System.Windows.Forms.Label
 	Public WithEvents Label14 As System.Windows.Forms.Label
 	Public WithEvents Label19 As System.Windows.Forms.Label
-	Private WithEvents ShowAllLabel As System.Windows.Forms.ToolStripStatusLabel
 
 #Region "Caricamento_controlli"
 

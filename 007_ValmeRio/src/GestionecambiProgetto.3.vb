@@ -2,7 +2,6 @@ Imports ADODB
 Imports ADODB.CursorTypeEnum
 Imports ADODB.LockTypeEnum
 Imports ValmeRio.GestisciExcel
-Imports System.Windows.Forms
 
 Partial Module GestionecambiProgetto
     'Aggiorna cash e Bank se necessario

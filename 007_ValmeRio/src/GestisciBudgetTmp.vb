@@ -146,7 +146,7 @@ Module GestisciBudgetTmp
     ''' includes both ends. The dates are written into the text, not bound, so the parameters
     ''' stay project then contact or account.
     ''' </summary>
-    Public Function Speso_budget_Date(ByRef C_Contatto, ByRef C_id_conto, ByRef C_Progetto, ByRef Datainizio As Date, ByRef DataFine As Date) As Decimal
+    Public Function Speso_budget_Date(ByRef C_Contatto As Object, ByRef C_id_conto As Object, ByRef C_Progetto As Object, ByRef Datainizio As Date, ByRef DataFine As Date) As Decimal
         Dim rs As New ADODB.Recordset
         Dim valori As New System.Collections.Generic.List(Of Object)
         If IsNt(C_Contatto) And IsNt(C_id_conto) Then
@@ -208,7 +208,7 @@ Module GestisciBudgetTmp
     ''' withdrawals of 120 give 380. It returns 0 when both contact and account are empty or the
     ''' sum is null.
     ''' </summary>
-    Public Function Speso_budget(ByRef C_Contatto, ByRef C_id_conto, ByRef C_Progetto, Optional ByRef Id1 As Double = 0, Optional ByRef Id2 As Double = 0) As Decimal
+    Public Function Speso_budget(ByRef C_Contatto As Object, ByRef C_id_conto As Object, ByRef C_Progetto As Object, Optional ByRef Id1 As Double = 0, Optional ByRef Id2 As Double = 0) As Decimal
         Dim rs As New ADODB.Recordset
         Dim valori As New System.Collections.Generic.List(Of Object)
         If IsNt(C_Contatto) And IsNt(C_id_conto) Then
@@ -528,7 +528,7 @@ ErrorF_ValoreBudgetEuro:
     ''' evaluated left to right. For example, quantities 2 + 1, durata 4, tasso 2 and prices 50
     ''' + 10 give 3 * 4 / 2 * 60 = 360.
     ''' </summary>
-    Public Function F_ValorePrevisione(ByRef idprogetto, ByRef idconto, ByRef idsede, ByRef Anno As Integer) As Decimal
+    Public Function F_ValorePrevisione(ByRef idprogetto As Object, ByRef idconto As Object, ByRef idsede As Object, ByRef Anno As Integer) As Decimal
         Dim rs As New ADODB.Recordset
         ' This runs on every call, before any check. It rewrites every null or zero tasso in
         ' the whole table to 1, so the division below never divides by zero. The change is
@@ -576,7 +576,7 @@ ErrorF_ValoreBudgetEuro:
     ''' reports its BudgetRevised2 sum, and an account with no revision 2 amounts gets 0 rather
     ''' than its base budget.
     ''' </summary>
-    Public Function Valore_budget(ByRef idprogetto As Double, ByRef idconto) As Decimal
+    Public Function Valore_budget(ByRef idprogetto As Double, ByRef idconto As Object) As Decimal
         Dim rs As New ADODB.Recordset
         Dim Ind_Val As Short
         If IsNt(idprogetto) Or IsNt(idconto) Then
@@ -679,7 +679,7 @@ ErrorF_ValoreBudgetEuro:
     ''' left untouched. So is any id whose last three characters read as 2: 1002 gives "002",
     ''' which compares equal to 2.
     ''' </summary>
-    Public Sub Applica_Tasso(ByRef rrcd1 As ADODB.Recordset, ByRef IdValuta As Integer, ByRef idprogetto, ByRef DateArray1() As String)
+    Public Sub Applica_Tasso(ByRef rrcd1 As ADODB.Recordset, ByRef IdValuta As Integer, ByRef idprogetto As Object, ByRef DateArray1() As String)
         If IdValuta = 1001 Or Right(IdValuta, 3) = 2 Then Exit Sub
         ' legge in ordine discendete i movimenti e nella data semplicemente modifica il tasso
         ' modifica solo se l IdContoBudget è zero
@@ -866,7 +866,7 @@ ErrorF_ValoreBudgetEuro:
     ''' rows, slots 1 to 3 get their Tasso and slots 4 to 12 stay 1. Rows past the twelfth are
     ''' ignored, and slot 0 is never written here.
     ''' </summary>
-    Public Sub leggi_tassi_cambio(ByRef IdValuta As Integer, ByRef ArrayValute() As Decimal, ByRef idprogetto)
+    Public Sub leggi_tassi_cambio(ByRef IdValuta As Integer, ByRef ArrayValute() As Decimal, ByRef idprogetto As Object)
         ' legge tutti i tassi di cambio quali sono stati inseriti nel cambio prezzi per tutti i mesi in cui è stato modificato
         ' ottenendo un array in cui consideri per ogni mese, se non compare un mese applichi il tasso di cambio non modificato
         ' dal cambio prezzo
@@ -974,7 +974,7 @@ ErrorF_ValoreBudgetEuro:
     ''' 1001, Expenses_* otherwise. N_Interim 1 to 12 follows the period order _1_1, _2_1, _1_2
     ''' … _2_6, so 4 gives _2_2. Any other value leaves the sum empty and the query fails.
     ''' </summary>
-    Public Function F_BudgetInterim(ByRef N_Interim As Integer, ByRef NomeTab As String, ByRef C_Valuta, ByRef C_Conto) As Double
+    Public Function F_BudgetInterim(ByRef N_Interim As Integer, ByRef NomeTab As String, ByRef C_Valuta As Object, ByRef C_Conto As Object) As Double
         Dim sql As String
         Dim rsi7 As ADODB.Recordset
         F_BudgetInterim = 0
@@ -1069,7 +1069,7 @@ ErrorF_ValoreBudgetEuro:
     ''' currency taken from F_ValutaReport. A project rejected by VerificaBudget jumps to the
     ''' end and returns 0.
     ''' </summary>
-    Public Function F_BudgetTotaleInterim(ByRef N_Interim As Integer, ByRef C_Progetto) As Double
+    Public Function F_BudgetTotaleInterim(ByRef N_Interim As Integer, ByRef C_Progetto As Object) As Double
         Dim sql As String
         Dim NomeTab As String
         Dim rsi7 As ADODB.Recordset
@@ -1158,7 +1158,7 @@ ErroreNonNumerico:
     ''' Total base budget of one account: budgetapproved for currency 1001, budgetproposal
     ''' otherwise. A null C_Valuta is treated as 1001 and written back to the caller.
     ''' </summary>
-    Public Function F_BudgetTotale(ByRef N_Interim As Integer, ByRef NomeTab As String, ByRef C_Valuta, ByRef C_Conto) As Double
+    Public Function F_BudgetTotale(ByRef N_Interim As Integer, ByRef NomeTab As String, ByRef C_Valuta As Object, ByRef C_Conto As Object) As Double
         Dim sql As String
         Dim rsi7 As ADODB.Recordset
         F_BudgetTotale = 0

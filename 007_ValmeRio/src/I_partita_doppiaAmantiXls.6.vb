@@ -11,7 +11,6 @@ Partial Friend Class I_partita_doppiaAmantiXls
 	Public WithEvents Option1_2 As System.Windows.Forms.RadioButton
 	Public WithEvents Command7 As System.Windows.Forms.Button
 	Public WithEvents Command6 As System.Windows.Forms.Button
-	Public WithEvents Righe As System.Data.DataTable
 	Public WithEvents Label21 As System.Windows.Forms.Label
 
 

@@ -30,7 +30,6 @@ Partial Class I_partita_doppia_ConValuta
     Public WithEvents Label14 As Label
     Public WithEvents Label7 As Label
     Public WithEvents Frame2 As GroupBox
-    Public WithEvents Elenco As DataTable
     Public WithEvents Label21 As Label
     Public WithEvents Command23 As Button
     Public WithEvents Button1 As Button

@@ -78,7 +78,7 @@ Partial Friend Class I_partita_doppia_ConValuta
 	Private WithEvents TabPage4 As System.Windows.Forms.TabPage
 	Private WithEvents Button3 As System.Windows.Forms.Button
 	Private WithEvents Button4 As System.Windows.Forms.Button
-	Private WithEvents Description As System.Windows.Forms.TextBox
+	Public WithEvents Description As System.Windows.Forms.TextBox
 	Private WithEvents Button8 As System.Windows.Forms.Button
 	Private WithEvents ComBudget14 As System.Windows.Forms.Button
     Private WithEvents NrRes As System.Windows.Forms.TextBox
@@ -127,5 +127,4 @@ Partial Friend Class I_partita_doppia_ConValuta
     ''' A ToolStripStatusLabel is not a Control. It is shown only after being added to the Items of
     ''' a StatusStrip or another ToolStrip.
     ''' </summary>
-    Private WithEvents ShowAllLabel As System.Windows.Forms.ToolStripStatusLabel
 End Class

@@ -12,7 +12,6 @@ Module ImportaInHq1
     Private C_Sede As Double
 
     Public errorImp As Boolean
-    Dim CnS As ADODB.Connection
 
     ''' <summary>
     ''' Replaces the partner income for one project, optionally narrowed by office and year. The

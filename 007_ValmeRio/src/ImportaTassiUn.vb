@@ -1,7 +1,6 @@
 #Region "Imports"
 
 Imports System.IO
-Imports System.Windows.Forms
 Imports System.Resources
 Imports System.ComponentModel
 Imports ADODB

@@ -1,7 +1,6 @@
 Option Strict Off
 Option Explicit On
 Imports ADODB
-Imports System.Windows.Forms
 Imports System.Data.SqlClient
 Partial Friend Class M_ConciliaBadge
 	Inherits System.Windows.Forms.Form

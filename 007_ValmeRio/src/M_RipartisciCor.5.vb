@@ -1,6 +1,5 @@
 Option Strict Off
 Option Explicit On
-Imports System.Windows.Forms
 Imports System.Data.OleDb
 Imports VB = Microsoft.VisualBasic
 Imports ADODB

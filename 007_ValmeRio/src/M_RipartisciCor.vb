@@ -48,7 +48,6 @@ Partial Friend Class M_RipartisciCor
     Dim ImportoDaRipartire As Double
     Dim Totale_euro As Double
     Dim Stringa_sql As String
-    Dim N_riga As Double, N_rigaStorno As Double
     Dim Non_Possibile As Boolean
     ''' <summary>
     ''' Decimal holds base-10 amounts exactly while the Double totals above do not: 0.1 + 0.2 as
@@ -63,27 +62,16 @@ Partial Friend Class M_RipartisciCor
     ''' </summary>
     Dim C_Donor As Double
     Dim LocaleAvere As Decimal
-    Dim C_Conto As Double
-    Dim C_IdGruppo As Double, C_Idmacro As Double
-    Dim C_Contatto As Double
+    Dim C_Idmacro As Double
     ''' <summary>
     ''' Until assigned this holds Date.MinValue, the year 1, which a SQL Server datetime column
     ''' rejects because its range starts in 1753.
     ''' </summary>
     Dim DataComodo As Date
-    Dim C_Valuta As Double
     Dim C_Progetto As Double
     Dim Controlla_BustaPaga As Boolean
-    Dim C_SedeAmm As Double
     Dim C_Sede As Double
-    Dim C_ContoOrigine As Double
-    Dim C_IdGruppoOrigine As Double
-    Dim C_SedeC As Double
-    Dim C_ProgettoRendiconto As Double
-    Dim C_progettorendicontoOrigine As Double
     Dim C_progettoOrigine As Double
-    Dim C_sedeAmmOrigine As Double
-    Dim C_SedeCompetenzaOrigine As Double
     Dim C_IdmacroOrigine As Double
     Dim C_contattoOrigine As Double
     Dim C_IdGruppoTransitorio As Double

@@ -1,5 +1,14 @@
 Partial Class M_RipartisciCorMR
     Inherits System.Windows.Forms.Form
+    Private components As System.ComponentModel.IContainer
+    Public ToolTip1 As System.Windows.Forms.ToolTip
+    Public WithEvents S_budget As System.Windows.Forms.TextBox
+    Public WithEvents Saldo1 As System.Windows.Forms.TextBox
+    Public WithEvents Frame1 As System.Windows.Forms.GroupBox
+    Public WithEvents Riga As System.Windows.Forms.TextBox
+    Public WithEvents Command2 As System.Windows.Forms.Button
+    Public WithEvents Command1 As System.Windows.Forms.Button
+    Public WithEvents ProgressBar1 As System.Windows.Forms.ProgressBar
 
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  

@@ -1288,13 +1288,13 @@ L0:
 
 					Case 2
 						''- Prima e Dopo la Virgola hanno lo stesso valore
-						If Round(Right(vData, 2) / 4, 1) - Round(Right(vData, 2) / 4, 0) = 0 Then
+						If Math.Round(Right(vData, 2) / 4, 1) - Math.Round(Right(vData, 2) / 4, 0) = 0 Then
 							If Left(vData, 2) > 29 Then
 								Risultato = False
 								Exit Sub
 							End If
 						End If
-						If Round(Right(vData, 2) / 4, 1) - Round(Right(vData, 2) / 4, 0) <> 0 Then
+						If Math.Round(Right(vData, 2) / 4, 1) - Math.Round(Right(vData, 2) / 4, 0) <> 0 Then
 							If Left(vData, 2) > 28 Then
 								Risultato = False
 								Exit Sub
@@ -1346,13 +1346,13 @@ L0:
 
 					Case 2
 						''- Prima e Dopo la Virgola hanno lo stesso valore
-						If Round(Right(vData, 2) / 4, 1) - Round(Right(vData, 2) / 4, 0) = 0 Then
+						If Math.Round(Right(vData, 2) / 4, 1) - Math.Round(Right(vData, 2) / 4, 0) = 0 Then
 							If Mid(vData, 3, 2) > 29 Then
 								Risultato = False
 								Exit Sub
 							End If
 						End If
-						If Round(Right(vData, 2) / 4, 1) - Round(Right(vData, 2) / 4, 0) <> 0 Then
+						If Math.Round(Right(vData, 2) / 4, 1) - Math.Round(Right(vData, 2) / 4, 0) <> 0 Then
 							If Mid(vData, 3, 2) > 28 Then
 								Risultato = False
 								Exit Sub

@@ -1,8 +1,6 @@
 Partial Friend Class MovimentiBadge_filtra
   Inherits System.Windows.Forms.Form
 
-  Public Overridable Property ElencoBiB1 As DataTable 'carica il contenuto della query nella datagrid
-  Public Overridable Property ElencoCB As DataTable
 
   Private Sub RidimensionaBiB1()
     On Error Resume Next

@@ -32,10 +32,6 @@ Partial Class MovimentiFondi
     Public WithEvents DataGridCBL2 As System.Windows.Forms.DataGridView
     Public WithEvents DataGridCBL3 As System.Windows.Forms.DataGridView
     Public WithEvents DataGridCBL4 As System.Windows.Forms.DataGridView
-    Public WithEvents Elenco As System.Data.DataTable
-    Public WithEvents Elenco2 As System.Data.DataTable
-    Public WithEvents Elenco3 As System.Data.DataTable
-    Public WithEvents Elenco4 As System.Data.DataTable
     Public WithEvents ProgressBar1 As System.Windows.Forms.ProgressBar
     Public WithEvents Label5 As System.Windows.Forms.Label
     Public WithEvents Label21 As System.Windows.Forms.Label

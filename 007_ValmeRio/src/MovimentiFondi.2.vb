@@ -5,7 +5,6 @@ Partial Friend Class MovimentiFondi
     Inherits System.Windows.Forms.Form
 
     Public WithEvents CheckBL74 As System.Windows.Forms.CheckBox
-    Private WithEvents ShowAllLabel As ToolStripStatusLabel
 
     Private Sub MovimentiFondi_FormClosed(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         ' Errors raised by Back_Form while the form closes are ignored.

@@ -1,5 +1,4 @@
 Imports System.data.Oledb
-Imports System.Windows.Forms
 Imports System.Drawing.Printing
 Imports System.ComponentModel
 

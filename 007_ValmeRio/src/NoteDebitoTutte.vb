@@ -1,7 +1,6 @@
 Option Strict Off
 Option Explicit On
 Imports VB = Microsoft.VisualBasic
-Imports System.Windows.Forms
 Imports System.Drawing
 Imports System.Data.SqlClient
 Imports ADODB

@@ -2,7 +2,6 @@ Partial Friend Class PagamentiEmissione3
     Inherits System.Windows.Forms.Form
 
 #Region "Dichiarazioni"
-    Private WithEvents ShowAllLabel As ToolStripStatusLabel
 
 #End Region
 

@@ -9,10 +9,10 @@ Partial Friend Class PagamentiEmissione3
 	''' <summary>
 	''' The # suffix makes these Double, and $ makes the fields below String.
 	''' </summary>
-	Dim C_banca#, C_Valuta#
+	Dim C_banca#
 	Dim C_ValutaB#
-	Dim C_Fornitore#, C_progR#, C_SedeAmm#, C_sedeCom#
-	Dim MIOCcorrente$, MIOAbi$, MioCab$, MIOCin$
+	Dim C_Fornitore#
+	Dim MIOCcorrente$
 	Private Sub VisualizzaBanca()
 		'scarico le banche labels
 		IbanSwift.Text = ""

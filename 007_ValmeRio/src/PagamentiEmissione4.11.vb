@@ -4,7 +4,6 @@ Imports ADODB
 Partial Class PagamentiEmissione4
     Inherits System.Windows.Forms.Form
 
-    Public Overridable Property Elenco As DataTable
 
     ''' <summary>
     ''' Recomputes the batch total into ImportoEmissione1; Button5 calls it again just before

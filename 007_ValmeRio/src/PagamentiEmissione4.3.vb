@@ -34,7 +34,6 @@ Partial Friend Class PagamentiEmissione4
     Public WithEvents lblLabels4 As System.Windows.Forms.Label
     Public WithEvents TotaleDistinta As System.Windows.Forms.TextBox
     Public WithEvents ProgressBar1 As System.Windows.Forms.ProgressBar
-    Private WithEvents ShowAllLabel As System.Windows.Forms.ToolStripStatusLabel
 
     ''' <summary>
     ''' Rebuilds the paying-bank list whenever SEPA is ticked or cleared, then refreshes the bank

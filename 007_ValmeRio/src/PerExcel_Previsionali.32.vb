@@ -1,7 +1,7 @@
 Imports System.Windows.Forms
 Imports System.IO
 Imports excel = Microsoft.Office.Interop.Excel
-Module PerExcel_Previsionali
+Partial Module PerExcel_Previsionali
     Dim Righe_saltate As Integer
 
     Dim mese1 As Double

@@ -1,21 +1,9 @@
-Module PerExcel_Previsionali
+Partial Module PerExcel_Previsionali
     Dim Col As Double
     Dim Rig As Double
     Dim Mese As Integer
     Dim DataI As Date
     Dim DataF As Date
-    Dim mese1 As Double
-    Dim mese2 As Double
-    Dim mese3 As Double
-    Dim mese4 As Double
-    Dim Mese5 As Double
-    Dim Mese6 As Double
-    Dim Mese7 As Double
-    Dim Mese8 As Double
-    Dim Mese9 As Double
-    Dim Mese10 As Double
-    Dim Mese11 As Double
-    Dim Mese12 As Double
     ''' <summary>
     ''' Writes on row Rig the planned transfers sent by C_Sede for the project and year, per month
     ''' and converted by rate, and on row Rig+1 the actual transfers sent in each month.

@@ -31,10 +31,6 @@ Module Per_ExcelBudget
     Private N As Integer
     Private Col As Integer
     Private F As Integer
-    Public arrayRighe() As Integer
-    Public arrayRigheA() As Integer
-    Public arrayRigheB() As Integer
-    Public arrayRigheD() As Integer
 
     Public ContaLivelli As Double
     Public VeroC As Boolean

@@ -1,5 +1,4 @@
 Imports System
-Imports System.Windows.Forms
 Partial Module Per_ExcelBudget_Selezione1
 
 

@@ -1,5 +1,4 @@
 Module Per_Excel_Conti
-    Private N As Short
     ''' <summary>
     ''' Builds the SQL that totals ledger movements per account over DateStart..DateEnd, with
     ''' account group, project, site, administrative site and currency columns.

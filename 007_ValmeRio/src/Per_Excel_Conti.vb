@@ -1,5 +1,4 @@
 Partial Module Per_Excel_Conti
-    Private RigaInizioConto As Integer
     Private RigaInizioSConto As Integer
     Private RigaInizioProgetto As Integer
     Private rigaInizioValuta As Integer
@@ -16,22 +15,14 @@ Partial Module Per_Excel_Conti
     ''' </summary>
     Private ArrayRigheTotaloni() As Integer
 
-    Private memoria_Mastro As String
-    Private memoria_Conto As String
     Private memoria_SConto As String
     Private memoria_SSConto As String
-    Private MemoriaValutaDes As String
-    Private MemoriaProgetto As Integer
-    Private MemoriaSede As Integer
     Private MemoriaSedeAmm As Integer
     ''' <summary>
     ''' Short stops at 32767; going past it overflows.
     ''' </summary>
     Private z2 As Short
-    Private z1 As Short
     Private z3 As Short
-    Private i As Short
-    Private Riga As Integer
     Private Colonna As Integer
     Private RipMastroDv As Double
     Private RipMastroAv As Double
@@ -68,10 +59,6 @@ Partial Module Per_Excel_Conti
     Private SuperTotaleB As Double
     Private Segue As Double
     Private Ffflag As Double
-    Private Stringa1 As String
-    Private Stringa2 As String
-    Private Stringa3 As String
-    Private Stringa4 As String
     Private Stringa5 As String
     Private Stringa6 As String
     Private IdCassa As Double

@@ -3,7 +3,6 @@ Option Explicit On
 
 Imports VB = Microsoft.VisualBasic
 Imports Microsoft.Office.Interop
-Imports System.Windows.Forms
 
 Partial Friend Class PreparaMastri_AccesCurr
 	Inherits System.Windows.Forms.Form

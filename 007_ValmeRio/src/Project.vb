@@ -54,15 +54,15 @@ Partial Friend Class Project
     ''' <summary>
     ''' Type suffixes: $ is String, # is Double, % is Integer.
     ''' </summary>
-    Private StringaExportDataGrid1$, PosStart1#, PosDgv1#
-    Private StringaExportDataGrid3$, PosStart3#, PosDgv3#
+    Private StringaExportDataGrid1$
+    Private StringaExportDataGrid3$
     ''' <summary>
     ''' Keys held as Double compare exactly only while they are whole numbers up to 2^53.
     ''' </summary>
     Private C_Sede#
     Private C_Periodo%
-    Private C_Valuta#, C_finanziatore#, C_sede_old#, C_Quale#, C_settore#
-    Private C_Numero_old$, C_Stato#, C_ProgettoPrincipale#, Description_old$, C_SedeSecondaria#, C_Area#, C_IdData%
+    Private C_Valuta#
+    Private C_Numero_old$
 
     ''' <summary>
     ''' In VB.NET the As clause covers every name in the list, so all three are String and start as

@@ -124,6 +124,14 @@ L0:
 u:
     End Sub
 
+    ''' <summary>
+    ''' The step that replaces the old financial lines is held by no file of the suite. It raises an
+    ''' error instead of doing nothing, so RimpiazzaLF's handler shows it and goes on with the next step.
+    ''' </summary>
+    Private Sub RimpiazzaLineeFinanziarie()
+        Err.Raise(5, "RimpiazzaLineeFinanziarie", "RimpiazzaLineeFinanziarie is missing: the financial lines were not replaced.")
+    End Sub
+
     Sub RiparaTabellaFinanziatore()
         ' With int columns this is integer division, e.g. 300042 gives 3. Ids of 100000 or less
         ' are left unchanged.

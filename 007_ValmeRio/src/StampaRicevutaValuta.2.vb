@@ -1,9 +1,5 @@
 Imports ADODB
 Partial Module StampaRicevutaValuta
-    Dim IdBanca As Double
-    Dim IdTerzi As Double
-    Dim IdTerzi1 As Double
-    Dim IdDonor As Integer
     ''' <summary>
     ''' Rebuilds the shared view PreparaStampaSommaLoco for project Id_Progetto. It gives one row
     ''' per account with local-currency net movements between DataInizio and DataFine, next to

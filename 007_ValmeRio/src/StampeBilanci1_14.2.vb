@@ -1,4 +1,4 @@
-Module StampeBilanci1_14
+Partial Module StampeBilanci1_14
 
 
     ''' <summary>

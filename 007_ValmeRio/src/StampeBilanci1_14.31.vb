@@ -1,4 +1,4 @@
-Module StampeBilanci1_14
+Partial Module StampeBilanci1_14
     Public Sub CaricaProjCofin(ByVal Anno As Long, ByVal DataFin As Date, ByVal DataEs As Date, ByVal DataIn As Date)
         On Error GoTo errlabel
         ' Each amount is zeroed when null before it is recalculated, and the error handler resumes

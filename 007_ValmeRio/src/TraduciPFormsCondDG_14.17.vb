@@ -2,7 +2,7 @@
 ''' Each routine here relabels the columns of one grid on an open form. It picks the text by the
 ''' client language code and falls back to Italian for any other code.
 ''' </summary>
-Module TraduciPFormsCondDG_14
+Partial Module TraduciPFormsCondDG_14
     ''' <summary>
     ''' Sets the headers of the currency and euro debit/credit columns of DataGridDett, at positions
     ''' 9 to 12.

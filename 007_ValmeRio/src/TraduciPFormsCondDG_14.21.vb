@@ -4,7 +4,7 @@
 ''' Italian headings in Case Else. Portuguese is "PO" here, so any other code for it also ends up in
 ''' Italian.
 ''' </summary>
-Module TraduciPFormsCondDG_14
+Partial Module TraduciPFormsCondDG_14
     ''' <summary>
     ''' Relabels Personale.DataGrid1. Columns 5 and 18 are never assigned in any language, so they
     ''' keep whatever header they already had. Calling it again just overwrites the same headers.

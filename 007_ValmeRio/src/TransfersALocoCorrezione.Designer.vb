@@ -1,5 +1,11 @@
 Partial Class TransfersALocoCorrezione
 	Inherits System.Windows.Forms.Form
+	Private components As System.ComponentModel.IContainer
+	Public ToolTip1 As System.Windows.Forms.ToolTip
+	Public WithEvents Frame2 As System.Windows.Forms.GroupBox
+	Public WithEvents Command4 As System.Windows.Forms.Button
+	Public WithEvents v_progetto As System.Windows.Forms.TextBox
+	Public WithEvents v_Valuta As System.Windows.Forms.TextBox
 #Region "Windows Form Designer generated code "
 	<System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
 		Me.components = New System.ComponentModel.Container

@@ -134,15 +134,6 @@ Partial Class TransfersProjToOngCor
         End If
     End Sub
 
-    ''' <summary>
-    ''' Text that is not numeric becomes an empty string, so only numeric text is concatenated into
-    ''' the SQL built below.
-    ''' </summary>
-    Private Function NumeroSql(ByVal Testo As String) As String
-        If IsNumeric(Testo) Then Return Testo
-        Return ""
-    End Function
-
 	Private Sub Command1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command1.Click
         ' With On Error Resume Next, a failing statement is skipped and the rest of the save still
         ' runs. The form closes at Errore only when execution falls through after

@@ -1,6 +1,5 @@
 Imports System.Windows
 Imports System.Drawing
-Imports System.Windows.Forms
 
 Partial Friend Class VisualizzaBustePaga
     Inherits System.Windows.Forms.Form
