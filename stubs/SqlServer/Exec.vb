@@ -259,6 +259,11 @@ Partial Public Class Session
                     If first = "INSERT" AndAlso Not seenSource Then seenSource = True : Continue For
                 Case "SET"
                     If first = "UPDATE" AndAlso Not seenSet Then seenSet = True : Continue For
+                    ' ALTER DATABASE x SET option
+                    If first = "ALTER" Then Continue For
+                Case "ROLLBACK", "COMMIT"
+                    ' ... SET SINGLE_USER WITH ROLLBACK IMMEDIATE
+                    If prev = "WITH" Then Continue For
                     If prev = "DELETE" OrElse prev = "UPDATE" Then Continue For
                 Case "INSERT", "UPDATE", "DELETE"
                     If prev = "ON" OrElse prev = "," OrElse prev = "FOR" OrElse prev = "BULK" Then Continue For
