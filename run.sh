@@ -77,6 +77,38 @@ server() {
     echo "the SQL Server stand-in did not start; see $data/server.log" >&2; return 1
 }
 
+# On a server that holds no company yet, the programs have nothing to open: the start makes the
+# company register (as 008's installer makes it) and one company, "Azienda Demo", whose tables are
+# those of 007's schema builder (007_ValmeRio/Files/Azienda.sql), with its head office.
+demo() {
+    cat > "$RUN/demo.csx" <<CSX
+using System.Data.SqlClient;
+var server = "Server=$SERVER;User Id=suite;Password=suite;Database=";
+var master = new SqlConnection(server + "master"); master.Open();
+var has = new SqlCommand("SELECT count(*) FROM sysdatabases WHERE name = 'CoGeDatiAzienda'", master).ExecuteScalar();
+if (System.Convert.ToInt32(has) == 0) {
+    new SqlCommand("CREATE DATABASE [CoGeDatiAzienda]", master).ExecuteNonQuery();
+    var r = new SqlConnection(server + "CoGeDatiAzienda"); r.Open();
+    new SqlCommand("CREATE TABLE [link_programma] ([id] [int] IDENTITY (1, 1) NOT NULL, [NomeAzienda] [varchar] (255) NULL, [Stringa_connessione_sql] [nvarchar] (255) NULL, [npw_access] [nvarchar] (255) NULL, [npw_sql] [nvarchar] (255) NULL, [wzzip] [nvarchar] (255) NULL, [wzunzip] [nvarchar] (50) NULL, [Nserver] [nvarchar] (250) NULL, [dbname] [nvarchar] (50) NULL, [nRoot] [nvarchar] (50) NULL, [Npassw] [nvarchar] (50) NULL, [ultimo] bit not null default '0', [nometerminale] [nvarchar] (255) NULL, [IndirizzoMdf] nvarchar(250) Null, [IndirizzoLdf] nvarchar(250) Null)", r).ExecuteNonQuery();
+    new SqlCommand("CREATE TABLE link_programmaTerminale (idAutonumber int NOT NULL IDENTITY (1, 1), Nometerminale nvarchar(255) null, ultimo int not null default 0, Version int not null default 0)", r).ExecuteNonQuery();
+    r.Close();
+}
+var reg = new SqlConnection(server + "CoGeDatiAzienda"); reg.Open();
+if (System.Convert.ToInt32(new SqlCommand("SELECT count(*) FROM link_programma", reg).ExecuteScalar()) == 0) {
+    new SqlCommand("CREATE DATABASE [CogeDatiDemo]", master).ExecuteNonQuery();
+    var az = new SqlConnection(server + "CogeDatiDemo"); az.Open();
+    foreach (var batch in System.Text.RegularExpressions.Regex.Split(System.IO.File.ReadAllText("$ROOT/007_ValmeRio/Files/Azienda.sql"), @"^GO\s*$", System.Text.RegularExpressions.RegexOptions.Multiline))
+        if (batch.Trim().Length > 0) new SqlCommand(batch, az).ExecuteNonQuery();
+    new SqlCommand("INSERT INTO sede (IdSede, Città, IdStato) VALUES (1, N'Roma', 1)", az).ExecuteNonQuery();
+    var add = new SqlCommand("INSERT INTO link_programma (NomeAzienda, dbname, Nserver) VALUES (@n, @d, @s)", reg);
+    add.Parameters.AddWithValue("@n", "Azienda Demo"); add.Parameters.AddWithValue("@d", "CogeDatiDemo"); add.Parameters.AddWithValue("@s", "$SERVER");
+    add.ExecuteNonQuery();
+    System.Console.WriteLine("made the company Azienda Demo (CogeDatiDemo)");
+}
+CSX
+    csharp -r:System.Data "$RUN/demo.csx"
+}
+
 program() {
     local exe
     exe=$(ls "$ROOT"/0*/src/bin/Debug/"$1".exe 2>/dev/null | head -1)
@@ -94,6 +126,7 @@ start)
     exe=$(program "$2")
     layout "$RUN/work"
     port_open || server "$RUN/work" "$RUN/sqldata"
+    [ "$2" = InstallaDataBaseSyvabex ] || demo
     display
     cd "$RUN/work"
     shift 2
