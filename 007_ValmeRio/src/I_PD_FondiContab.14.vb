@@ -233,7 +233,7 @@ CNGCLggDiffCambio_Err:
             .Fields("bankcharges").Value = I_PD_Fondi.CNGCBankcharges.Text
             .Fields("Received").Value = I_PD_Fondi.CNGCreceived.Text
             ' The rate is rounded to 6 decimals; for example, 0.0183456789 is stored as 0.018346.
-            .Fields("ExchangeRate").Value = Math.Round(I_PD_Fondi.CNGCExchangeRate_C.Text, 6)
+            .Fields("ExchangeRate").Value = Math.Round(CDbl(I_PD_Fondi.CNGCExchangeRate_C.Text), 6)
 
 
             ' An empty box leaves numerotransazione unset rather than writing an empty value.
@@ -300,7 +300,7 @@ CNGCLggDiffCambio_Err:
             .Fields("grossbirr").Value = I_PD_Fondi.CNGCAmountInCurrency.Text
             .Fields("bankcharges").Value = 0
             .Fields("Received").Value = I_PD_Fondi.CNGCAmountInCurrency.Text
-            .Fields("ExchangeRate").Value = Math.Round(I_PD_Fondi.CNGCExchangeRate.Text, 6)
+            .Fields("ExchangeRate").Value = Math.Round(CDbl(I_PD_Fondi.CNGCExchangeRate.Text), 6)
 
 
             If Not IsNothing.IsNt(I_PD_Fondi.CNGCNumTr_S.Text) Then

@@ -20,7 +20,7 @@ Partial Module I_PD_FondiContab
         ' a rate of 50 gives 197.00.
         TCOMC_Received = I_PD_Fondi.TCOMReceived.Text / I_PD_Fondi.TCOMExcRate_C.Text
         TCOMC_Received = Math.Round(TCOMC_Received, 2)
-        TCOMC_Transferred = Math.Round(I_PD_Fondi.TCOMChanged.Text, 2)
+        TCOMC_Transferred = Math.Round(CDbl(I_PD_Fondi.TCOMChanged.Text), 2)
         ' The three reporting-currency amounts balance: clearing credit of Transferred equals bank
         ' debit of Received plus charges debit of TCOM_VBank. Example: transferred 200.00 and
         ' received 197.00 leave 3.00 for the charges line.

@@ -54,7 +54,7 @@ Partial Module I_PD_FondiContab
 
         ' The euro amount is the net transferred, rounded to 2 decimals. The same rounding is used
         ' for the charge row and the transit rows, so the rows balance.
-        rrcd4.Fields("eurodepositi").Value = Math.Round(I_PD_Fondi.TRNetTransferred.Text, 2)
+        rrcd4.Fields("eurodepositi").Value = Math.Round(CDbl(I_PD_Fondi.TRNetTransferred.Text), 2)
 
         rrcd4.Fields("europrelievi").Value = 0
 
@@ -290,7 +290,7 @@ Partial Module I_PD_FondiContab
             ' The euro charge is gross minus the already rounded net, so the sending and charge
             ' euro amounts add up to the bank's gross. Example: gross 1000.00 and net 984.996 give
             ' a net of 985.00 and a charge of 15.00.
-            rrcd4.Fields("eurodepositi").Value = Math.Round(I_PD_Fondi.TRGrossTransferred.Text - Math.Round(I_PD_Fondi.TRNetTransferred.Text, 2), 2)
+            rrcd4.Fields("eurodepositi").Value = Math.Round(I_PD_Fondi.TRGrossTransferred.Text - Math.Round(CDbl(I_PD_Fondi.TRNetTransferred.Text), 2), 2)
 
 
 
@@ -385,7 +385,7 @@ Partial Module I_PD_FondiContab
             End If
 
             rrcd4.Fields("importoprelievi").Value = 0
-            rrcd4.Fields("eurodepositi").Value = Math.Round(I_PD_Fondi.TRNetTransferred.Text, 2)
+            rrcd4.Fields("eurodepositi").Value = Math.Round(CDbl(I_PD_Fondi.TRNetTransferred.Text), 2)
             rrcd4.Fields("europrelievi").Value = 0
             rrcd4.Fields("IdValuta").Value = I_PD_Variabili.PD_Val
 
@@ -492,7 +492,7 @@ Partial Module I_PD_FondiContab
             If IsNt(I_PD_Fondi.TRTransfersChargeVal.Text) = False Then
                 rrcd4.Fields("importoprelievi").Value = I_PD_Fondi.TRAmountInCurr.Text - I_PD_Fondi.TRTransfersChargeVal.Text + 0.0
             End If
-            rrcd4.Fields("europrelievi").Value = Math.Round(I_PD_Fondi.TRNetTransferred.Text, 2)
+            rrcd4.Fields("europrelievi").Value = Math.Round(CDbl(I_PD_Fondi.TRNetTransferred.Text), 2)
 
 
             If rrcd4.Fields("importoprelievi").Value < 0 Then
