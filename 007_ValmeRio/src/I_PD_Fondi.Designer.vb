@@ -110,7 +110,7 @@ Partial Friend Class I_PD_Fondi
     Public WithEvents CNGCLabel9 As System.Windows.Forms.Label
     Public WithEvents CNGCNetTransferred As System.Windows.Forms.TextBox
     Public WithEvents CNGCNumTr_C As System.Windows.Forms.TextBox
-    Public WithEvents CNGCNumTr_DC As System.Windows.Forms.ComboBox
+    Public WithEvents CNGCNumTr_DC As System.Windows.Forms.TextBox
     Public WithEvents CNGCNumTr_S As System.Windows.Forms.TextBox
     Public WithEvents CNGCNumTrGcC As System.Windows.Forms.TextBox
     Public WithEvents CNGCNumTrGcS As System.Windows.Forms.TextBox
@@ -395,7 +395,7 @@ Partial Friend Class I_PD_Fondi
     Public WithEvents TCOMNetTransferred As System.Windows.Forms.TextBox
     Public WithEvents TCOMNumTr_C As System.Windows.Forms.TextBox
     Public WithEvents TCOMNumTr_S As System.Windows.Forms.TextBox
-    Public WithEvents TCOMNumTrGc_Dc As System.Windows.Forms.ComboBox
+    Public WithEvents TCOMNumTrGc_Dc As System.Windows.Forms.TextBox
     Public WithEvents TCOMNumTrGcC As System.Windows.Forms.TextBox
     Public WithEvents TCOMNumTrGcS As System.Windows.Forms.TextBox
     Public WithEvents TCOMReceived As System.Windows.Forms.TextBox
@@ -679,7 +679,7 @@ Partial Friend Class I_PD_Fondi
         Me.CNGCLabel9 = New System.Windows.Forms.Label()
         Me.CNGCNetTransferred = New System.Windows.Forms.TextBox()
         Me.CNGCNumTr_C = New System.Windows.Forms.TextBox()
-        Me.CNGCNumTr_DC = New System.Windows.Forms.ComboBox()
+        Me.CNGCNumTr_DC = New System.Windows.Forms.TextBox()
         Me.CNGCNumTr_S = New System.Windows.Forms.TextBox()
         Me.CNGCNumTrGcC = New System.Windows.Forms.TextBox()
         Me.CNGCNumTrGcS = New System.Windows.Forms.TextBox()
@@ -964,7 +964,7 @@ Partial Friend Class I_PD_Fondi
         Me.TCOMNetTransferred = New System.Windows.Forms.TextBox()
         Me.TCOMNumTr_C = New System.Windows.Forms.TextBox()
         Me.TCOMNumTr_S = New System.Windows.Forms.TextBox()
-        Me.TCOMNumTrGc_Dc = New System.Windows.Forms.ComboBox()
+        Me.TCOMNumTrGc_Dc = New System.Windows.Forms.TextBox()
         Me.TCOMNumTrGcC = New System.Windows.Forms.TextBox()
         Me.TCOMNumTrGcS = New System.Windows.Forms.TextBox()
         Me.TCOMReceived = New System.Windows.Forms.TextBox()
@@ -1168,15 +1168,15 @@ Partial Friend Class I_PD_Fondi
         Me.TabPage23.SuspendLayout()
         Me.TabPage25.SuspendLayout()
         Me.TabPage3.SuspendLayout()
-        Me.TLHQFrame5.SuspendLayout()
-        Me.TCOMFrame7.SuspendLayout()
-        Me.TCOMFrame5.SuspendLayout()
         Me.CNGCFrame5.SuspendLayout()
-        Me.TONGFrame7.SuspendLayout()
-        Me.TLHQFrame4.SuspendLayout()
-        Me.TRFrame1.SuspendLayout()
-        Me.TONGFrame5.SuspendLayout()
         Me.CNGCFrame7.SuspendLayout()
+        Me.TCOMFrame5.SuspendLayout()
+        Me.TCOMFrame7.SuspendLayout()
+        Me.TLHQFrame4.SuspendLayout()
+        Me.TLHQFrame5.SuspendLayout()
+        Me.TONGFrame5.SuspendLayout()
+        Me.TONGFrame7.SuspendLayout()
+        Me.TRFrame1.SuspendLayout()
         Me.SuspendLayout()
         Me.TabPage1.Name = "TabPage1"
         Me.TabPage1.TabIndex = 1
@@ -4342,24 +4342,24 @@ Partial Friend Class I_PD_Fondi
         Me.Name = "I_PD_Fondi"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "Npw - Non Profit World"
-        Me.CNGCFrame7.ResumeLayout(False)
-        Me.CNGCFrame7.PerformLayout()
-        Me.TONGFrame5.ResumeLayout(False)
-        Me.TONGFrame5.PerformLayout()
         Me.TRFrame1.ResumeLayout(False)
         Me.TRFrame1.PerformLayout()
-        Me.TLHQFrame4.ResumeLayout(False)
-        Me.TLHQFrame4.PerformLayout()
         Me.TONGFrame7.ResumeLayout(False)
         Me.TONGFrame7.PerformLayout()
-        Me.CNGCFrame5.ResumeLayout(False)
-        Me.CNGCFrame5.PerformLayout()
-        Me.TCOMFrame5.ResumeLayout(False)
-        Me.TCOMFrame5.PerformLayout()
-        Me.TCOMFrame7.ResumeLayout(False)
-        Me.TCOMFrame7.PerformLayout()
+        Me.TONGFrame5.ResumeLayout(False)
+        Me.TONGFrame5.PerformLayout()
         Me.TLHQFrame5.ResumeLayout(False)
         Me.TLHQFrame5.PerformLayout()
+        Me.TLHQFrame4.ResumeLayout(False)
+        Me.TLHQFrame4.PerformLayout()
+        Me.TCOMFrame7.ResumeLayout(False)
+        Me.TCOMFrame7.PerformLayout()
+        Me.TCOMFrame5.ResumeLayout(False)
+        Me.TCOMFrame5.PerformLayout()
+        Me.CNGCFrame7.ResumeLayout(False)
+        Me.CNGCFrame7.PerformLayout()
+        Me.CNGCFrame5.ResumeLayout(False)
+        Me.CNGCFrame5.PerformLayout()
         Me.TabPage3.ResumeLayout(False)
         Me.TabPage3.PerformLayout()
         Me.TabPage25.ResumeLayout(False)
