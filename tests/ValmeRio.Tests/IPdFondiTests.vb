@@ -21,6 +21,8 @@ Public Class IPdFondiTests
             Azienda.Sql(ditta.Db, "insert into progetti (ID, TitoloBreve, Chiuso, IdSede) values (@p0, @p1, 0, 1)", Progetto, "Pozzi")
             Azienda.Sql(ditta.Db, "insert into elencosedi (Città) values (@p0)", "Roma")
             Azienda.Sql(ditta.Db, "insert into valute (Id, Descrizione, IdSede) values (1001, @p0, 1)", "EUR")
+            Azienda.Sql(ditta.Db, "insert into valute (Id, Descrizione, IdSede) values (2, @p0, 1)", "USD")
+            Azienda.Sql(ditta.Db, "insert into CambiInfoEuro (IsoValuta, Inizio, Fine, Tasso) values (@p0, @p1, @p2, 1.25)", "USD", New Date(2024, 3, 1), New Date(2024, 3, 31))
             Azienda.Sql(ditta.Db, "insert into conti (IdConto, NomeConto, ContoReport, IdProgetto) values (101, @p0, @p1, @p2)", "Crediti v/Donor", "01.01", Progetto)
             Azienda.Sql(ditta.Db, "insert into conti (IdConto, NomeConto, ContoReport, IdProgetto) values (102, @p0, @p1, @p2)", "Contributi Donor", "02.01", Progetto)
             Azienda.Sql(ditta.Db, "insert into contatti (IdContatto, NomeSocietà, Badge, IdTipoAnagrafica) values (7, @p0, @p1, 3)", "Fondazione Acqua", "")
@@ -39,7 +41,7 @@ Public Class IPdFondiTests
 
     ''' <summary>Opens the form as I_PD's button does, fills the tab and presses its save button;
     ''' returns the messages shown.</summary>
-    Private Function Registra(importo As String, Optional data As String = "15/03/2024") As List(Of String)
+    Private Function Registra(importo As String, Optional valuta As Integer = 1001) As List(Of String)
         Azienda.ModaliChiuse(Sub() Azienda.Chiama("TreatForms", "LoadForm", "I_Pd_Fondi", True))
         Dim f = Azienda.Maschera("I_PD_Fondi")
         Assert.True(Azienda.Visibile("I_PD_Fondi"))
@@ -48,8 +50,8 @@ Public Class IPdFondiTests
         Scegli(f, "FPDCData1", 101)
         Scegli(f, "FPDCData2", 7)
         Scegli(f, "FPDcData3", 102)
-        Scegli(f, "FPDcValuta", 1001)
-        f.Controls.Find("FPData", True)(0).Text = data
+        Scegli(f, "FPDcValuta", valuta)
+        f.Controls.Find("FPData", True)(0).Text = "15/03/2024"
         f.Controls.Find("FPContratto", True)(0).Text = importo
         f.Controls.Find("FPDescription", True)(0).Text = "Contratto Acqua"
         Return Azienda.ModaliChiuse(Sub() CType(f.Controls.Find("FPCommand1", True)(0), Button).PerformClick())
@@ -86,6 +88,15 @@ Public Class IPdFondiTests
         Dim r = Righe(numero)
         Assert.Equal({102, 500D, 0D, 500D}, {CInt(r.Rows(0)("idconto")), CDec(r.Rows(0)("eurodepositi")), CDec(r.Rows(0)("europrelievi")), CDec(r.Rows(0)("importodepositi"))})
         Assert.Equal({101, 0D, 500D, 500D}, {CInt(r.Rows(1)("idconto")), CDec(r.Rows(1)("eurodepositi")), CDec(r.Rows(1)("europrelievi")), CDec(r.Rows(1)("importoprelievi"))})
+    End Sub
+
+    <Fact>
+    Public Sub UnContrattoInValutaVaInEuroAlCambioInforEuroDelMese()
+        Registra("1500,00", 2)
+        Dim numero = Azienda.Sql(Ditta.Db, "select max(numerotransazione) from partitadoppia").Rows(0)(0)
+        Dim r = Righe(numero)
+        Assert.Equal({101, 1200D, 2}, {CInt(r.Rows(0)("idconto")), CDec(r.Rows(0)("eurodepositi")), CInt(r.Rows(0)("idvaluta"))})
+        Assert.Equal({102, 1200D, 2}, {CInt(r.Rows(1)("idconto")), CDec(r.Rows(1)("europrelievi")), CInt(r.Rows(1)("idvaluta"))})
     End Sub
 
     <Fact>
