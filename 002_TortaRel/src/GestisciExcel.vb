@@ -58,6 +58,8 @@ Module GestisciExcel
     ''' not start.
     ''' </summary>
     Public Sub AccessProcessKill()
+        ' A process that ends while the list is read has no name any more: it is skipped.
+        On Error Resume Next
         For Each p As Process In Process.GetProcesses()
             SQL = p.ProcessName.ToString
             If SQL Like "MSACCESS*" Then p.Kill()

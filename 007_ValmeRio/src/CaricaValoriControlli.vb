@@ -103,7 +103,7 @@ Module CaricaValoriControlli
 
         cs.Close()
 
-        Combo.text = ""
+        Combo.SelectedIndex = -1
 
         Exit Sub
 Fine:
@@ -129,7 +129,7 @@ Fine:
 
         Cs_close(cs1, sqlTCommand)
 
-        Combo.text = ""
+        Combo.SelectedIndex = -1
 
         Exit Sub
 Fine:
@@ -154,7 +154,7 @@ Fine:
         Combo.ValueMember = NomeId
 
         Cs_close(cs2, sqlTCommand)
-        Combo.text = ""
+        Combo.SelectedIndex = -1
 
         Exit Sub
 Fine:
@@ -180,7 +180,7 @@ Fine:
 
         Cs_close(cs3, sqlTCommand)
 
-        Combo.text = ""
+        Combo.SelectedIndex = -1
 
         Exit Sub
 Fine:
@@ -206,7 +206,7 @@ Fine:
 
         Cs_close(cs6, sqlTCommand)
 
-        Combo.text = ""
+        Combo.SelectedIndex = -1
 
         Exit Sub
 Fine:
@@ -235,7 +235,7 @@ Fine:
 
         cs.Close()
 
-        Combo.text = ""
+        Combo.SelectedIndex = -1
 
     End Sub
 
@@ -265,7 +265,7 @@ Fine:
 
         cs.Close()
 
-        Combo.text = ""
+        Combo.SelectedIndex = -1
 
     End Sub
     Public Sub CaricaCBBLines(ByVal Combo As Object, ByVal C_Progetto As Double, ByVal Hq As Boolean, ByVal Alfa As Boolean)
@@ -300,7 +300,7 @@ Fine:
 
         cs.Close()
 
-        Combo.text = ""
+        Combo.SelectedIndex = -1
 
     End Sub
     Public Sub CaricaCBGCoge(ByVal Combo As Object, ByVal Alfa As Boolean)
@@ -331,7 +331,7 @@ Fine:
 
         cs.Close()
 
-        Combo.text = ""
+        Combo.SelectedIndex = -1
 
     End Sub
 
@@ -357,7 +357,7 @@ Fine:
 
         cs.Close()
 
-        Combo.text = ""
+        Combo.SelectedIndex = -1
 
     End Sub
     Public Sub CaricaCBStati(ByVal Combo As Object)
@@ -381,7 +381,7 @@ Fine:
 
         cs.Close()
 
-        Combo.text = ""
+        Combo.SelectedIndex = -1
 
     End Sub
     Public Sub CaricaCBValute(ByVal Combo As Object)
@@ -406,7 +406,7 @@ Fine:
 
         cs.Close()
 
-        Combo.text = ""
+        Combo.SelectedIndex = -1
 
     End Sub
 
@@ -432,7 +432,7 @@ Fine:
 
         Cs_close(cs2, sqlTCommand)
 
-        Combo.text = ""
+        Combo.SelectedIndex = -1
 
     End Sub
 
@@ -457,7 +457,7 @@ Fine:
 
         cs.Close()
 
-        Combo.text = ""
+        Combo.SelectedIndex = -1
 
     End Sub
 
@@ -484,7 +484,7 @@ Fine:
 
         cs.Close()
 
-        Combo.text = ""
+        Combo.SelectedIndex = -1
 
     End Sub
     Public Sub CaricaCBContatti(ByVal Combo As Object)
@@ -507,7 +507,7 @@ Fine:
 
         cs.Close()
 
-        Combo.text = ""
+        Combo.SelectedIndex = -1
 
     End Sub
     Public Sub CaricaCBBadge(ByVal Combo As Object)
@@ -530,7 +530,7 @@ Fine:
 
         cs.Close()
 
-        Combo.text = ""
+        Combo.SelectedIndex = -1
 
     End Sub
     Public Sub CaricaCBBeneficiari(ByVal Combo As Object)
@@ -554,7 +554,7 @@ Fine:
 
         cs.Close()
 
-        Combo.text = ""
+        Combo.SelectedIndex = -1
 
     End Sub
     Public Sub CaricaCBDonor(ByVal Combo As Object)
@@ -578,7 +578,7 @@ Fine:
 
         cs.Close()
 
-        Combo.text = ""
+        Combo.SelectedIndex = -1
 
     End Sub
     Public Sub CaricaCBClienti(ByVal Combo As Object)
@@ -602,7 +602,7 @@ Fine:
 
         cs.Close()
 
-        Combo.text = ""
+        Combo.SelectedIndex = -1
 
     End Sub
     Public Sub CaricaCBCreditori(ByVal Combo As Object)
@@ -626,7 +626,7 @@ Fine:
 
         cs.Close()
 
-        Combo.text = ""
+        Combo.SelectedIndex = -1
 
     End Sub
     Public Sub CaricaCBStaff(ByVal Combo As Object)
@@ -650,7 +650,7 @@ Fine:
 
         cs.Close()
 
-        Combo.text = ""
+        Combo.SelectedIndex = -1
 
     End Sub
     Public Sub CaricaCBSoci(ByVal Combo As Object)
@@ -674,7 +674,7 @@ Fine:
 
         cs.Close()
 
-        Combo.text = ""
+        Combo.SelectedIndex = -1
 
     End Sub
 
@@ -698,7 +698,7 @@ Fine:
 
         cs.Close()
 
-        Combo.text = ""
+        Combo.SelectedIndex = -1
 
     End Sub
     Public Sub CaricaCBSponsor(ByVal Combo As Object)
@@ -723,7 +723,7 @@ Fine:
 
         cs.Close()
 
-        Combo.text = ""
+        Combo.SelectedIndex = -1
 
     End Sub
     Public Sub CaricaCBLocalStaff(ByVal Combo As Object)
@@ -748,7 +748,7 @@ Fine:
 
         cs.Close()
 
-        Combo.text = ""
+        Combo.SelectedIndex = -1
 
     End Sub
 
@@ -779,7 +779,7 @@ Fine:
 
         cs.Close()
 
-        Combo.text = ""
+        Combo.SelectedIndex = -1
 
     End Sub
     Public Function CaricaValore(ByRef Sorgente As String, ByRef NomeCampo As String, ByRef Codice As String, ByRef Campo As Object) As String
