@@ -595,7 +595,7 @@ errori1:
 			PosDgvCCG1 = DataGridCCG.CurrentRow.Index
 			' And is evaluated before Or, so F3 alone shows the help while key code 219 needs
 			' Control.
-			If eventArgs.Control And eventArgs.KeyCode = 219 Or eventArgs.KeyCode = vbKeyF3 Then
+			If eventArgs.Control And eventArgs.KeyCode = 219 Or eventArgs.KeyCode = Keys.F3 Then
 				MsgBox(S_InfoCtrlZ_SelectAll & vbCrLf & S_InfoCtrlX_UnSelectAll)
 
                 ' toglie la spunta a tutte le righe

@@ -284,8 +284,8 @@ End Sub
 			.Fields("DBname").Value = newDatabase
 			.Fields("NomeAzienda").Value = "Training Sede"
             .Fields("Stringa_connessione_sql").Value = newDatabase
-            .Fields("prireno_access").Value = "Prireno_locale_sql.mdb"
-            .Fields("prireno_sql").Value = "Prireno_locale_sql.mdb"
+            .Fields("npw_access").Value = "Prireno_locale_sql.mdb"
+            .Fields("npw_sql").Value = "Prireno_locale_sql.mdb"
             .Fields("Nserver").Value = Nome_Server
             .Fields("nRoot").Value = Leggi_UID
             .Fields("nPassw").Value = Leggi_PWD
@@ -570,7 +570,7 @@ End Sub
         cn_Synchro.Execute(" update link_programma set Stringa_connessione_sql ='CogeDati'")
         cn_Synchro.Execute(" update link_programma set Nserver ='(Local)'")
         cn_Synchro.Execute(" update link_programma set dbname ='CogeDati'")
-        cn_Synchro.Execute(" update link_programma set prireno_sql ='prireno_locale_sql.mdb'")
+        cn_Synchro.Execute(" update link_programma set npw_sql ='prireno_locale_sql.mdb'")
         cn_Synchro.Execute(" update link_programma set NomeAzienda ='" & Replace(Nome_Azienda, "'", "''") & "'")
 
         lblStep3.Text = "Setup data ........."

@@ -14,7 +14,6 @@ Partial Friend Class I_Iva
     Public WithEvents DcBadge As System.Windows.Forms.ComboBox
 
     Public WithEvents Label43 As System.Windows.Forms.Label
-    Private WithEvents ShowAllLabel As ToolStripStatusLabel
 
     Private Sub Command1_Click(eventSender As Object, eventArgs As EventArgs) Handles Command1.Click
         ' The invoice number is mandatory only for tipoiva "A" and "AR".

@@ -1,7 +1,6 @@
 Partial Class I_Iva
     Inherits System.Windows.Forms.Form
 
-    Private Elenco As New System.Data.DataTable
     Private Command01 As New System.Data.SqlClient.SqlCommand
     Private ShowAllLabel As New System.Windows.Forms.ToolStripStatusLabel("Show &All")
 

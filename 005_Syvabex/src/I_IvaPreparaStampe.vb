@@ -13,6 +13,7 @@ Partial Friend Class I_IvaPreparaStampe
 	
 	Dim DataIn As Date
 	Dim Datafin As Date
+	Dim DataComodo As Date
 	Dim Mese_Adesso As Date
 	Dim Mese_Ultimo As Date
 	Dim Liquidazione As Double

@@ -394,4 +394,86 @@ Errore_MDB_StampaFatture:
 
 	End Sub
 
+	''' <summary>
+	''' The taxable amounts of transaction numerotransazione whose VAT is not deductible (view
+	''' EstraiIvaNonDeducibile) go to ImponibileNDEuro, where Sub_IvaNonDed finds them.
+	''' </summary>
+	Private Sub Sub_NonDed(ByRef SezIva As Integer, ByRef tipoiva As String, ByRef numerotransazione As String, ByRef Progressivo As Integer, ByRef Pagina As Double)
+		Sub_RigheIva("EstraiIvaNonDeducibile", "ImponibileNDEuro", "", SezIva, tipoiva, numerotransazione, Progressivo, Pagina)
+	End Sub
+
+	''' <summary>
+	''' The taxable amounts whose VAT is deductible in part (view EstraiIvaParzDeducibile) go to
+	''' ImponibileEuro with their deduction share.
+	''' </summary>
+	Private Sub Sub_ParzDed(ByRef SezIva As Integer, ByRef tipoiva As String, ByRef numerotransazione As String, ByRef Progressivo As Integer, ByRef Pagina As Double)
+		Sub_RigheIva("EstraiIvaParzDeducibile", "ImponibileEuro", "", SezIva, tipoiva, numerotransazione, Progressivo, Pagina)
+	End Sub
+
+	''' <summary>
+	''' The deductible share of a partly deductible VAT (view EstraiTotIvaParzDeducibile) goes to
+	''' IvaDeducibile on a row that holds a taxable amount at the same rate.
+	''' </summary>
+	Private Sub Sub_IvaParzDed(ByRef SezIva As Integer, ByRef tipoiva As String, ByRef numerotransazione As String, ByRef Progressivo As Integer, ByRef Pagina As Double)
+		Sub_RigheIva("EstraiTotIvaParzDeducibile", "IvaDeducibile", "ImponibileEuro", SezIva, tipoiva, numerotransazione, Progressivo, Pagina)
+	End Sub
+
+	''' <summary>
+	''' Writes the euro totals per rate and deduction share of one transaction, read from the view
+	''' Vista, into column Colonna of StampaIvaOr under Progressivo, as ElenchiIva's Sub_Imponibile
+	''' and Sub_IvaDed do for the other kinds: each total goes on the first row of the group whose
+	''' Colonna is still empty (with ConImponibile, one that holds that column at the same rate), or
+	''' on a new row. rrcd1 is left open on the group, as those subs leave it.
+	''' </summary>
+	Private Sub Sub_RigheIva(ByVal Vista As String, ByVal Colonna As String, ByVal ConImponibile As String, ByRef SezIva As Integer, ByRef tipoiva As String, ByRef numerotransazione As String, ByRef Progressivo As Integer, ByRef Pagina As Double)
+		Dim K As New ADODB.Recordset
+		Dim Cmd As New ADODB.Command
+		Dim S As String
+		' A register whose type holds an A takes deposits minus withdrawals, as Sub_Imponibile does.
+		If LCase(tipoiva) Like "*a*" Then
+			S = "select sum(eurodepositi-europrelievi) as Importo, Aliquota, QuotaDeduzione FROM "
+		Else
+			S = "select sum(europrelievi-eurodepositi) as Importo, Aliquota, QuotaDeduzione FROM "
+		End If
+		Cmd.ActiveConnection = cn
+		Cmd.CommandText = S & Vista & " where SezIva = ? and tipoiva = ? and numerotransazione = ? group By Aliquota, QuotaDeduzione order by Aliquota"
+		Cmd.Parameters.Append(Cmd.CreateParameter("SezIva", ADODB.DataTypeEnum.adDouble, ADODB.ParameterDirectionEnum.adParamInput, 0, SezIva))
+		Cmd.Parameters.Append(Cmd.CreateParameter("TipoIva", ADODB.DataTypeEnum.adVarWChar, ADODB.ParameterDirectionEnum.adParamInput, Math.Max(1, Len(tipoiva)), tipoiva))
+		Cmd.Parameters.Append(Cmd.CreateParameter("Transazione", ADODB.DataTypeEnum.adDouble, ADODB.ParameterDirectionEnum.adParamInput, 0, Val(numerotransazione)))
+		K.Open(Cmd, , ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
+		Do While Not K.EOF
+			rrcd1.Close()
+			Cmd = New ADODB.Command
+			Cmd.ActiveConnection = cn_temp
+			S = "Select * FROM StampaIvaOr where progressivo = ? and " & Colonna & " is null"
+			Cmd.Parameters.Append(Cmd.CreateParameter("Progressivo", ADODB.DataTypeEnum.adDouble, ADODB.ParameterDirectionEnum.adParamInput, 0, Progressivo))
+			If ConImponibile <> "" Then
+				S = S & " and not " & ConImponibile & " is null and aliquota = ?"
+				Cmd.Parameters.Append(Cmd.CreateParameter("Aliquota", ADODB.DataTypeEnum.adDouble, ADODB.ParameterDirectionEnum.adParamInput, 0, K.Fields("Aliquota").Value))
+			End If
+			Cmd.CommandText = S & " Order by id"
+			rrcd1.Open(Cmd, , ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+			If rrcd1.EOF Then
+				rrcd1.AddNew()
+				rrcd1.Fields("Pagina").Value = Pagina
+				rrcd1.Fields("Progressivo").Value = Progressivo
+			End If
+			rrcd1.Fields(Colonna).Value = K.Fields("Importo").Value
+			rrcd1.Fields("Aliquota").Value = K.Fields("Aliquota").Value
+			rrcd1.Fields("QuotaDeduzione").Value = K.Fields("QuotaDeduzione").Value
+			rrcd1.Update()
+			K.MoveNext()
+		Loop
+		K.Close()
+	End Sub
+
+	''' <summary>
+	''' Clears what an earlier print left before a new one: the running sequence number and the
+	''' progress bar.
+	''' </summary>
+	Private Sub Pulisci()
+		Progressivo = 0
+		ProgressBar1.Value = 0
+	End Sub
+
 End Class

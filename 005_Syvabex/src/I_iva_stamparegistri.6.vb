@@ -14,7 +14,7 @@ Partial Friend Class I_Iva_stamparegistri
 		If IsNothing.IsNt(Anno.Text) = True Then Exit Sub
 		VerificaData()
 
-		MDIForm1.Dialog1.Filter = "Excel file(*.xls)|*.xls"
+		CommonDialog1.Filter = "Excel file(*.xls)|*.xls"
 		Dim Intracom As Boolean = False
 		If CheckIntra.CheckState = System.Windows.Forms.CheckState.Checked Then
 			Intracom = True

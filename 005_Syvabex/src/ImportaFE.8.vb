@@ -6,7 +6,6 @@ Imports System.Windows.Forms.DataGridView
 Partial Public Class ImportaFE
     Inherits System.Windows.Forms.Form
 
-    Dim F%
 
     ''' <summary>
     ''' Rebuilds the detail grid from the workstation's temporary table. The hard-coded column

@@ -857,7 +857,7 @@ OkLock:
         P_AggiornaLoco(NT_RIPARTITA, Identificasede.Id_SedeGlobale)
         ' This runs after the lines are written, so payment due dates are built from the final
         ' entry.
-        AggiornaScadenziari(NT_RIPARTITA, Identificasede.Id_SedeGlobale)
+        AggiornaScadenziari(NT_RIPARTITA, Identificasede.Id_SedeGlobale, False)
 
         ' This checks the entry just written, by journal number and seat.
         CheckDifferenceReportNTransazione(NT_RIPARTITA, Identificasede.Id_SedeGlobale)

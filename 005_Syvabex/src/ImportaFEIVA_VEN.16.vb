@@ -4,7 +4,7 @@ Partial Public Class ImportaFEIVA_VEN
     Inherits System.Windows.Forms.Form
 
 #Region "Dichiarazioni"
-	Public WithEvents DataPag, DataDoc, Data As TextBox
+	Public WithEvents DataPag As TextBox
 #End Region
 
 #Region "Metodi"
@@ -224,7 +224,7 @@ Partial Public Class ImportaFEIVA_VEN
         ' transaction.
         Call P_AggiornaLoco(DProgressivo, Id_SedeGlobale)
 
-        Call AggiornaScadenziari(DProgressivo, Id_SedeGlobale)
+        Call AggiornaScadenziari(DProgressivo, Id_SedeGlobale, False)
 
         Call CheckDifferenceReportNTransazione(DProgressivo, Id_SedeGlobale)
 

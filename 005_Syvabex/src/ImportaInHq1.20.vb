@@ -13,7 +13,7 @@ Public Sub Import_Cespiti(ByRef DbOut As String, ByRef DbSource As String)
     Err.Clear()
     NumInd = 0
     ReDim arrInd(NumInd)
-    CnS.Open(VariabiliLocali.StringaSynchro)
+    CnS.Open(Variabili.StringaSynchro)
 
     Ssql = "select idsedelocale from Cespiti where not " & "IdSedeLocale" & " is null"
     ' With global office 1, offices with id 1 or lower are not imported.
@@ -133,7 +133,7 @@ Public Sub Import_Cespiti(ByRef DbOut As String, ByRef DbSource As String)
         Ssql = Ssql & vbCrLf & ")"
         CreaEseguiSpImport(Ssql)
 
-        CnS.Open(VariabiliLocali.StringaSynchro)
+        CnS.Open(Variabili.StringaSynchro)
         Ssql = "select * from Cespiti"
         Ssql = Ssql & vbCrLf & " where "
         Ssql = Ssql & vbCrLf & " " & "IdSedeLocale" & " =" & C_Sede
@@ -212,10 +212,10 @@ Public Sub Import_Cespiti(ByRef DbOut As String, ByRef DbSource As String)
         rrcd0.Close()
         CnS.Close()
         ' Child rows are imported only after their parent Cespiti rows exist in the head office.
-        Call Import_CespitiAmmortamenti(ApriDbSede.Nome_Db, VariabiliLocali.NomeDbSynchro, C_Sede)
-        Call Import_CespitiGareOfferte(ApriDbSede.Nome_Db, VariabiliLocali.NomeDbSynchro, C_Sede)
-        Call Import_CespitiOfferte(ApriDbSede.Nome_Db, VariabiliLocali.NomeDbSynchro, C_Sede)
-        Call Import_ControlloProceduraAcquisti(ApriDbSede.Nome_Db, VariabiliLocali.NomeDbSynchro, C_Sede)
+        Call Import_CespitiAmmortamenti(ApriDbSede.Nome_Db, Variabili.NomeDbSynchro, C_Sede)
+        Call Import_CespitiGareOfferte(ApriDbSede.Nome_Db, Variabili.NomeDbSynchro, C_Sede)
+        Call Import_CespitiOfferte(ApriDbSede.Nome_Db, Variabili.NomeDbSynchro, C_Sede)
+        Call Import_ControlloProceduraAcquisti(ApriDbSede.Nome_Db, Variabili.NomeDbSynchro, C_Sede)
         AggiornaSynchro(IdSource, "Import in " & DbOut & " Cespiti", "")
     Next
     Exit Sub

@@ -4,8 +4,6 @@
 ''' </summary>
 Module ImportaInHq1
     Dim Ssql As String
-    Public CnS As ADODB.Connection
-    Public IdSource As Long
     ''' <summary>
     ''' Copies funzione rows from DbSource into DbOut, keyed on ComodoAutoNumberSede. Both names go
     ''' inside square brackets in the SQL, so they must not contain "]".
@@ -444,5 +442,23 @@ errore:
 
     End Sub
 
+
+    ''' <summary>
+    ''' The last identity value that the table Tabella (such as "Db.[dbo].[funzione]") has
+    ''' handed out, or 0 when it has none.
+    ''' </summary>
+    Private Function Ado_lastCodice(ByVal Tabella As String) As Long
+        Dim Rs As New ADODB.Recordset
+        Dim Cmd As New ADODB.Command
+        Cmd.ActiveConnection = cn
+        Cmd.CommandType = ADODB.CommandTypeEnum.adCmdText
+        Cmd.CommandText = "SELECT IDENT_CURRENT(?) AS Codice"
+        Cmd.Parameters.Append(Cmd.CreateParameter("Tabella", ADODB.DataTypeEnum.adVarWChar, ADODB.ParameterDirectionEnum.adParamInput, Math.Max(1, Len(Tabella)), Tabella))
+        Rs.Open(Cmd, , ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
+        If Not Rs.EOF Then
+            If Not IsNt(Rs.Fields("Codice").Value) Then Ado_lastCodice = Rs.Fields("Codice").Value
+        End If
+        Rs.Close()
+    End Function
 
 End Module

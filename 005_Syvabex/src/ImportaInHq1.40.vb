@@ -1,5 +1,5 @@
 Imports ADODB
-Imports Syvabex.VariabiliLocali
+Imports Syvabex.Variabili
 Imports Syvabex.ModuliUniversali
 Imports Microsoft.VisualBasic.FileIO.FileSystem
 Imports System.Windows.Forms

@@ -156,7 +156,7 @@ Partial Module ImportaInHq1
         CreaEseguiSpImport(Ssql)
 
 
-        DsrSource = VariabiliLocali.StringaSynchro
+        DsrSource = Variabili.StringaSynchro
         CnS = New ADODB.Connection
         ' If ExpTabelle1_14.errorImp is set, the routine ends here and the row-by-row pass is
         ' skipped. The batch above has already run.
@@ -336,7 +336,7 @@ errore:
         If Identificasede.Id_SedeGlobale <> 1 And Identificasede.Id_SedeGlobale = F_Coordinamento(Identificasede.Id_SedeGlobale) And Identificasede.Id_SedeGlobale <> VariabiliComuni.Id_sede Then
 
 
-            DsrSource = VariabiliLocali.StringaSynchro
+            DsrSource = Variabili.StringaSynchro
             ' CnS is not created here. The module-level instance must already exist and be closed.
             CnS.Open(DsrSource)
 

@@ -1,7 +1,6 @@
 Partial Class ImportaParziale
     Inherits System.Windows.Forms.Form
 
-    Property Elenco As DataTable
 
     Private Sub RidimensionaTab2()
         On Error Resume Next

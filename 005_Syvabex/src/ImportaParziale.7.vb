@@ -55,8 +55,8 @@ Partial Class ImportaParziale
         End If
         ' Projects are read from the synchronization database, but the scratch table lives in the
         ' main database (cn).
-        rrcd2.Open(sql, cn_Synchro, adOpenKeyset, adLockPessimistic)
-        rrcd1.Open("TempNomiBudget" & NomePc, cn, adOpenKeyset, adLockPessimistic)
+        rrcd2.Open(sql, cn_Synchro, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+        rrcd1.Open("TempNomiBudget" & NomePc, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
 
         Do While Not rrcd2.EOF
@@ -88,7 +88,7 @@ Partial Class ImportaParziale
                     End If
                     sql = sql & vbCrLf & ", Count(IdConto) as Righe "
                     sql = sql & vbCrLf & " From " & NomeTabellaSql(Nomebudget)
-                    rrcd0.Open(sql, cn_Synchro, adOpenKeyset, adLockPessimistic)
+                    rrcd0.Open(sql, cn_Synchro, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                     ' The main-database fields are zeroed here so the comparisons after the loop
                     ' see 0, not NULL, when the budget is missing there. For example, RigheHq 0
                     ' and RigheImport 12 gives SelBudget = 1.
@@ -112,7 +112,7 @@ Partial Class ImportaParziale
                     ' other out.
                     sql = sql & vbCrLf & " WHERE Revisions> 0"
                     sql = sql & vbCrLf & " And IdProgetto =" & rrcd2!ID
-                    rrcd0.Open(sql, cn_Synchro, adOpenKeyset, adLockPessimistic)
+                    rrcd0.Open(sql, cn_Synchro, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                     If Not rrcd0.EOF Then
                         ' SUM over no matching rows still returns one row, holding NULL. The EOF
                         ' check cannot catch that, so the 0 set above is kept.
@@ -133,7 +133,7 @@ Partial Class ImportaParziale
                     sql = sql & vbCrLf & " From Conti"
                     sql = sql & vbCrLf & " WHERE Revisions< 0"
                     sql = sql & vbCrLf & " And IdProgetto =" & rrcd2!ID
-                    rrcd0.Open(sql, cn_Synchro, adOpenKeyset, adLockPessimistic)
+                    rrcd0.Open(sql, cn_Synchro, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                     If Not rrcd0.EOF Then
                         If Not IsDBNull(rrcd0!Rev1) Then
                             .Fields("StornoRev1").Value = rrcd0!Rev1
@@ -179,7 +179,7 @@ Partial Class ImportaParziale
                     End If
                     sql = sql & vbCrLf & ", Count(IdConto) as Righe "
                     sql = sql & vbCrLf & " From " & NomeTabellaSql(Nomebudget)
-                    rrcd0.Open(sql, cn, adOpenKeyset, adLockPessimistic)
+                    rrcd0.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                     If Not rrcd0.EOF Then
                         .Fields("budgetSql").Value = rrcd0!budget
                         .Fields("AumentiSql1").Value = 0
@@ -193,7 +193,7 @@ Partial Class ImportaParziale
                     sql = sql & vbCrLf & " From Conti"
                     sql = sql & vbCrLf & " WHERE Revisions> 0"
                     sql = sql & vbCrLf & " And IdProgetto =" & rrcd2!ID
-                    rrcd0.Open(sql, cn, adOpenKeyset, adLockPessimistic)
+                    rrcd0.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                     If Not rrcd0.EOF Then
                         If Not IsDBNull(rrcd0!Rev1) Then
                             .Fields("AumentiSql1").Value = rrcd0!Rev1
@@ -206,7 +206,7 @@ Partial Class ImportaParziale
                     sql = sql & vbCrLf & " From Conti"
                     sql = sql & vbCrLf & " WHERE Revisions< 0"
                     sql = sql & vbCrLf & " And IdProgetto =" & rrcd2!ID
-                    rrcd0.Open(sql, cn, adOpenKeyset, adLockPessimistic)
+                    rrcd0.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                     If Not rrcd0.EOF Then
                         If Not IsDBNull(rrcd0!Rev1) Then
                             .Fields("StornoSql1").Value = rrcd0!Rev1

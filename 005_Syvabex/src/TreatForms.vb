@@ -3,7 +3,6 @@ Imports System.Math
 Partial Module TreatForms
     Public L_Form() As String
     Public I_load As Double
-    Public Ripeti As Boolean
     Public Sub LoadForm(ByRef NomeForm As String, ByRef SiNo As Boolean)
         If SiNo = False Then
         Else
@@ -43,4 +42,47 @@ Partial Module TreatForms
         Next
         Return False
     End Function
+
+    ''' <summary>
+    ''' Shows the form whose class is named n (any case); a name that is no form resets the history
+    ''' to the company form Avvio_Azienda and shows it.
+    ''' </summary>
+    Public Sub ShowForm(ByRef n As String)
+        Dim F As Form = TrovaForm(n)
+        If F Is Nothing Then
+            I_load = 0
+            ReDim L_Form(0)
+            L_Form(I_load) = "Avvio_Azienda"
+            Avvio_Azienda.Show()
+        Else
+            F.Show()
+        End If
+    End Sub
+
+    Public Sub ViewForm(ByRef n As String)
+        ' Errors while setting visibility are ignored.
+        On Error Resume Next
+        Dim F As Form = TrovaForm(n)
+        If F Is Nothing Then
+            I_load = 0
+            ReDim L_Form(0)
+            L_Form(I_load) = "Avvio_Azienda"
+            Avvio_Azienda.Visible = True
+        Else
+            F.Visible = True
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The default instance (My.Forms) of the form class named n, or of its "_14" copy, or Nothing.
+    ''' </summary>
+    Private Function TrovaForm(ByVal n As String) As Form
+        Dim P As Reflection.PropertyInfo
+        For Each Nome As String In {n, n & "_14"}
+            P = My.Forms.GetType().GetProperty(Nome, Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance Or Reflection.BindingFlags.IgnoreCase)
+            If P IsNot Nothing Then Return P.GetValue(My.Forms, Nothing)
+        Next
+        Return Nothing
+    End Function
+
 End Module
