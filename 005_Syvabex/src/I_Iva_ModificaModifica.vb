@@ -75,4 +75,96 @@ Partial Friend Class I_Iva_ModificaModifica
     Private N_riga As Double
     Private C_ValutaOld As Double
     Private N_riga_intestazione As Double
+    ''' <summary>
+    ''' The project, office and administrative office of the invoice under correction, chosen as
+    ''' in I_Iva: a project above 10000001 brings its office and a default currency, an office
+    ''' opens the line frame, and focus moves on to the contact.
+    ''' </summary>
+    Private Sub DcProgetto_SelectionChangeCommitted(ByVal sender As Object, ByVal e As EventArgs) Handles DcProgetto.SelectionChangeCommitted
+        If DcProgetto.SelectedValue Is Nothing Then Exit Sub
+        C_Progetto = DcProgetto.SelectedValue
+        C_ProgettoRendiconto = C_Progetto
+        ProgettoScelto()
+        DcProgetto.Text = CaricaValore("progetti", "titolobreve", "id", C_ProgettoRendiconto)
+    End Sub
+
+    Private Sub DcProgetto_KeyPress(ByVal eventSender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DcProgetto.KeyPress
+        If Asc(e.KeyChar) = 13 Or Asc(e.KeyChar) = 9 Then
+            e.Handled = True
+            ProgettoScelto()
+        End If
+    End Sub
+
+    Private Sub ProgettoScelto()
+        If IsNt(C_ProgettoRendiconto) = False And C_ProgettoRendiconto > 10000001 Then
+            C_SedeCompetenza = Sede_progetto(C_ProgettoRendiconto)
+            If IsNt(C_SedeAmm) Then C_SedeAmm = Id_SedeGlobale
+            If IsNt(C_Valuta) Then C_Valuta = 1001
+            CaricaCB(DataCombo3, "Select id, descrizione from valute order by descrizione", "descrizione", "id")
+            DataCombo3.Text = CaricaValore("valute", "descrizione", "id", C_Valuta)
+            ComboSedeAmm.Text = CaricaValore("elencosedi", "città", "idsede", C_SedeAmm)
+            ComboSede.Text = CaricaValore("elencosedi", "città", "idsede", C_SedeCompetenza)
+        End If
+        ComboSede.Focus()
+    End Sub
+
+    Private Sub DcProgetto_Leave(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles DcProgetto.Leave
+        CaricaDcBitem()
+    End Sub
+
+    Private Sub ComboSede_SelectionChangeCommitted(ByVal sender As Object, ByVal e As EventArgs) Handles ComboSede.SelectionChangeCommitted
+        If ComboSede.SelectedValue Is Nothing Then Exit Sub
+        C_SedeCompetenza = ComboSede.SelectedValue
+        ComboSede.Text = ComboSede.SelectedItem.ToString
+        SedeScelta()
+    End Sub
+
+    Private Sub ComboSede_Enter(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles ComboSede.Enter
+        ' A project above 10000001 has given the office already: the field is passed over.
+        If C_ProgettoRendiconto > 10000001 Then
+            SedeScelta()
+        Else
+            ComboSede.Select(0, Len(ComboSede.Text))
+        End If
+    End Sub
+
+    Private Sub ComboSede_KeyPress(ByVal eventSender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ComboSede.KeyPress
+        If Asc(e.KeyChar) = 13 Or Asc(e.KeyChar) = 9 Then
+            e.Handled = True
+            If IsNt(C_SedeCompetenza) = False Then SedeScelta()
+        End If
+    End Sub
+
+    Private Sub SedeScelta()
+        If IsNt(C_SedeAmm) Then C_SedeAmm = Id_SedeGlobale
+        ComboSedeAmm.Text = CaricaValore("elencosedi", "città", "idsede", C_SedeAmm)
+        Frame2.Enabled = True
+        DataGrid2.Visible = True
+        If UsaSedeAmm() = True Then
+            ComboSedeAmm.Focus()
+        Else
+            DataCombo2.Focus()
+        End If
+    End Sub
+
+    Private Sub ComboSedeAmm_SelectionChangeCommitted(ByVal sender As Object, ByVal e As EventArgs) Handles ComboSedeAmm.SelectionChangeCommitted
+        If ComboSedeAmm.SelectedValue Is Nothing Then Exit Sub
+        C_SedeAmm = ComboSedeAmm.SelectedValue
+        ComboSedeAmm.Text = ComboSedeAmm.SelectedItem.ToString
+        If IsNt(C_SedeAmm) = False Then DataCombo2.Focus()
+    End Sub
+
+    Private Sub ComboSedeAmm_Enter(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles ComboSedeAmm.Enter
+        If IsNt(C_SedeAmm) Then C_SedeAmm = Id_SedeGlobale
+        ComboSedeAmm.Text = CaricaValore("elencosedi", "città", "idsede", C_SedeAmm)
+        ComboSedeAmm.Select(0, Len(ComboSedeAmm.Text))
+    End Sub
+
+    Private Sub ComboSedeAmm_KeyPress(ByVal eventSender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ComboSedeAmm.KeyPress
+        If Asc(e.KeyChar) = 13 Or Asc(e.KeyChar) = 9 Then
+            e.Handled = True
+            If IsNt(C_SedeAmm) = False Then DataCombo2.Focus()
+        End If
+    End Sub
+
 End Class
