@@ -257,7 +257,6 @@ Partial Friend Class I_Iva_stamparegistri
                     rrcd1.Fields("QuotaDeduzione").Value = FormatNumber(TImpArray(1), 2)
                 End If
                 rrcd1.Update()
-                rrcd1.Close()
 
                 i += 4
             Next

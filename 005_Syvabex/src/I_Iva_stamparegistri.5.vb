@@ -134,7 +134,6 @@ Partial Class I_Iva_stamparegistri
                     TImpArray(i) = TImpArray(i) + ImpArray(i)
                     TIvDArray(i) = TIvDArray(i) + IvDArray(i)
                     TIvNDArray(i) = TIvNDArray(i) + IvNDArray(i)
-                    .Close()
 
                 End With
             End If

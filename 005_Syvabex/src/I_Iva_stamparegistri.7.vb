@@ -120,6 +120,7 @@ Partial Class I_Iva_stamparegistri
 						TImpArray(1) = TImpArray(1) + rrcd0!europrelievi - rrcd0!eurodepositi
 
 					End If
+					.Update()
 				End With
 
 			End If

@@ -1,0 +1,123 @@
+Imports System.IO
+Imports System.Windows.Forms
+Imports Xunit
+
+''' <summary>
+''' The VAT jobs of 005 on a company made on the stand-in, through the forms' own code: the VAT
+''' register print, which reaches Access (the stand-in writes C:\coge\Reports\&lt;report&gt;.txt).
+''' </summary>
+Public Class IvaTests
+    Implements IClassFixture(Of Azienda), IDisposable
+
+    Private ReadOnly Ditta As Azienda
+    ' The treatments' ids: invoice total, taxable at 22%, deductible VAT.
+    Private TrTotale, TrImponibile, TrIva As Integer
+
+    Public Sub New(ditta As Azienda)
+        Me.Ditta = ditta
+        ditta.Apri()
+        Azienda.Campo("AbilitazioneUtente", "AB_Iva") = True
+        Azienda.Campo("AbilitazioneUtente", "AB_Inserisci") = True
+        ' The main menu, as the user reaches the VAT menu from it (it names the reports' database).
+        Azienda.ModaliChiuse(Sub() Azienda.Chiama("TreatForms", "LoadForm", "avvio_1", True))
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Azienda.ChiudiForm()
+    End Sub
+
+    Private Sub Dati(testo As String, ParamArray valori() As Object)
+        Azienda.Sql(Ditta.Db, testo, valori)
+    End Sub
+
+    ''' <summary>What a company holds before its first invoice: purchase register 1 (monthly
+    ''' settlement, printed in final up to the end of 2023), the treatments (invoice total, taxable at 22% fully deductible, deductible, partly
+    ''' deductible and non-deductible VAT),
+    ''' the company's name and VAT number, a supplier.</summary>
+    Private Sub ImpostaIva()
+        For Each t In {"partitadoppia", "IvaSezionale", "IvaTrattamento", "IvaTipoTrattamento", "datiazienda", "contatti"}
+            Dati("DELETE FROM " & t)
+        Next
+        Dati("INSERT INTO IvaSezionale (id, idSede, descrizione, Liquidazione, Intra, UltimaDataAcquisti, UltimaDataAcquistiR, UltimaDataVendite, UltimaDataVenditeR, UltimoProgressivoAcquisti, UltimoProgressivoVendite, UltimaPaginaAcquisti, UltimaPaginaVendite) VALUES (1, 1, @p0, 1, 0, @p1, @p1, @p1, @p1, 0, 0, 0, 0)", "Acquisti", #12/31/2023#)
+        Dati("INSERT INTO IvaTrattamento (Sigla, Tipo, Descrizione) VALUES ('TF', 1, @p0)", "Totale fattura")
+        Dati("INSERT INTO IvaTrattamento (Sigla, Tipo, Aliquota, Descrizione, DetrazioneIva, QuotaDetrazione) VALUES ('22', 2, 22, @p0, 1, 100)", "Imponibile 22%")
+        Dati("INSERT INTO IvaTrattamento (Sigla, Tipo, Aliquota, Descrizione, DetrazioneIva, QuotaDetrazione) VALUES ('IVA', 99, 22, @p0, 1, 100)", "Iva detraibile")
+        Dati("INSERT INTO IvaTrattamento (Sigla, Tipo, Descrizione, DetrazioneIva, QuotaDetrazione) VALUES ('IPD', 97, @p0, 1, 0)", "Iva parz. detraibile")
+        Dati("INSERT INTO IvaTrattamento (Sigla, Tipo, Descrizione, DetrazioneIva, QuotaDetrazione) VALUES ('IND', 98, @p0, 0, 0)", "Iva non detraibile")
+        Dati("INSERT INTO IvaTipoTrattamento (Sigla, Tipo, Descrizione, DetrazioneIva) VALUES ('TF', 1, @p0, 0)", "Totale")
+        Dati("INSERT INTO IvaTipoTrattamento (Sigla, Tipo, Descrizione, DetrazioneIva) VALUES ('IMP', 2, @p0, 1)", "Imponibile")
+        Dati("INSERT INTO IvaTipoTrattamento (Sigla, Tipo, Descrizione, DetrazioneIva) VALUES ('IVA', 99, @p0, 1)", "Iva")
+        Dati("INSERT INTO datiazienda (Nome, PartitaIva) VALUES (@p0, '01234567890')", "Ditta Prova")
+        Dati("INSERT INTO contatti (IdContatto, NomeSocietà) VALUES (7, @p0)", "Fornitore Uno")
+        Dim id = Function(tipo As Integer) CInt(Azienda.Sql(Ditta.Db, "SELECT IdAutoNumber FROM IvaTrattamento WHERE Tipo = @p0", tipo).Rows(0)(0))
+        TrTotale = id(1)
+        TrImponibile = id(2)
+        TrIva = id(99)
+    End Sub
+
+    ''' <summary>A purchase invoice as I_Iva posts it on register 1: the supplier's total, then the
+    ''' taxable amount and the deductible VAT with no contact.</summary>
+    Private Sub Acquisto(transazione As Integer, numero As Integer, data As Date, imponibile As Decimal)
+        Dim iva = Math.Round(imponibile * 0.22D, 2)
+        Dim riga = "INSERT INTO partitadoppia (NumeroTransazione, DataTransazione, IDContatto, SezIva, TipoIva, NumeroFattura, NumeroFatturaAcquisto, DataFattura, TraIva, Aliquota, QuotaDeduzione, EuroDepositi, EuroPrelievi, ImportoDepositi, ImportoPrelievi, IdSede) VALUES (@p0, @p1, @p8, 1, 'A', @p2, @p3, @p1, @p4, @p5, 100, @p6, @p7, @p6, @p7, 1)"
+        Dati(riga, transazione, data, numero, "F-" & numero, TrTotale, 0, 0D, imponibile + iva, 7)
+        Dati(riga, transazione, data, numero, "F-" & numero, TrImponibile, 22, imponibile, 0D, 0)
+        Dati(riga, transazione, data, numero, "F-" & numero, TrIva, 22, iva, 0D, 0)
+    End Sub
+
+    ''' <summary>A sales invoice on register 1: the client's total, the taxable amount and the VAT due,
+    ''' on the other side from a purchase.</summary>
+    Private Sub Vendita(transazione As Integer, numero As Integer, data As Date, imponibile As Decimal)
+        Dim iva = Math.Round(imponibile * 0.22D, 2)
+        Dim riga = "INSERT INTO partitadoppia (NumeroTransazione, DataTransazione, IDContatto, SezIva, TipoIva, NumeroFattura, DataFattura, TraIva, Aliquota, QuotaDeduzione, EuroDepositi, EuroPrelievi, ImportoDepositi, ImportoPrelievi, IdSede) VALUES (@p0, @p1, @p7, 1, 'V', @p2, @p1, @p3, @p4, 100, @p5, @p6, @p5, @p6, 1)"
+        Dati(riga, transazione, data, numero, TrTotale, 0, imponibile + iva, 0D, 7)
+        Dati(riga, transazione, data, numero, TrImponibile, 22, 0D, imponibile, 0)
+        Dati(riga, transazione, data, numero, TrIva, 22, 0D, iva, 0)
+    End Sub
+
+    Private Function RegistroIva() As Form
+        Dim f = Azienda.Maschera("I_Iva_stamparegistri")
+        Azienda.ModaliChiuse(Sub() f.Show())
+        Dim tipo = Azienda.Controllo(Of ComboBox)(f, "Combo4")
+        tipo.SelectedItem = "A"
+        Dim sezionale = Azienda.Controllo(Of ComboBox)(f, "DCSezionale")
+        sezionale.SelectedValue = 1D
+        Azienda.Evento(sezionale, "OnSelectionChangeCommitted", EventArgs.Empty)
+        Return f
+    End Function
+
+    <Fact>
+    Public Sub IlRegistroIvaStampaOgniFatturaDellAnnoConImponibileEIvaEApreIlReport()
+        ImpostaIva()
+        Acquisto(1, 1, #3/10/2024#, 100D)
+        Acquisto(2, 2, #4/20/2024#, 50D)
+        File.Delete("C:/coge/Reports/StampaRegistroIva.txt")
+        Dim f = RegistroIva()
+        Azienda.Controllo(Of TextBox)(f, "Anno").Text = "2024"
+        Dim messaggi = Azienda.ModaliChiuse(Sub() Azienda.Controllo(Of Button)(f, "Command1").PerformClick())
+        Dim righe = Azienda.Sql(Ditta.Db, "SELECT NumeroFattura, Descrizione, ImponibileEuro, IvaDeducibile FROM StampaIva WHERE Aliquota = '22' ORDER BY ID")
+        Assert.True(righe.Rows.Count = 2, String.Join("|", messaggi))
+        Assert.Equal({"1", "100,00", "22,00"}, {CStr(righe.Rows(0)(0)), CStr(righe.Rows(0)(2)), CStr(righe.Rows(0)(3))})
+        Assert.Equal({"2", "50,00", "11,00"}, {CStr(righe.Rows(1)(0)), CStr(righe.Rows(1)(2)), CStr(righe.Rows(1)(3))})
+        Assert.Contains("Report: StampaRegistroIva", File.ReadAllText("C:/coge/Reports/StampaRegistroIva.txt"))
+    End Sub
+
+    <Fact>
+    Public Sub LaLiquidazioneDelMeseSaldaLIvaDegliAcquistiConQuellaDelleVenditeDelMese()
+        ImpostaIva()
+        Acquisto(1, 1, #3/10/2024#, 100D)
+        Vendita(2, 1, #3/15/2024#, 200D)
+        Acquisto(3, 2, #4/20/2024#, 50D)
+        File.Delete("C:/coge/Reports/LiquidazioneIvaEuro2023.txt")
+        Dim f = Azienda.Maschera("I_IvaPreparaStampe")
+        Azienda.ModaliChiuse(Sub() f.Show())
+        Azienda.Controllo(Of TextBox)(f, "Mese").Text = "3"
+        Azienda.Controllo(Of TextBox)(f, "Anno").Text = "2024"
+        ' No credit of the month before is deducted.
+        Azienda.ModaliChiuse(Sub() Azienda.Controllo(Of Button)(f, "Command6").PerformClick(), DialogResult.No)
+        Dim iva = Azienda.Sql(Ditta.Db, "SELECT SUM(IvaDetraibile), MIN(Saldo) FROM ViewLiquidazioneIVA WHERE Tipo = 99")
+        Assert.Equal(-22D, CDec(iva.Rows(0)(0)))
+        Assert.Equal(-22D, CDec(iva.Rows(0)(1)))
+        Assert.Contains("Report: LiquidazioneIvaEuro2023", File.ReadAllText("C:/coge/Reports/LiquidazioneIvaEuro2023.txt"))
+    End Sub
+End Class
