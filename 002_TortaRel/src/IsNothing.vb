@@ -22,6 +22,9 @@ Module IsNothing
         '====================================
         Select Case varTypname.Name
             '====================================
+            Case "Field"
+                ' An ADO field stands for its value, as in rs!Name.
+                Return IsNt(VarToTest.Value)
             Case "Empty"
                 Return blnIsNt
             Case "ComboBox"

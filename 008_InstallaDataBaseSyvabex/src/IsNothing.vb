@@ -23,8 +23,13 @@ Module IsNothing
         ' name falls through to True.
         Select Case TheType.Name
 
+            Case "Field"
+                ' An ADO field stands for its value, as in rs!Name.
+                Return IsNt(varToTest.Value)
+
             Case "Empty"
                 Return IsNt
+
 
             Case "Keys"
 

@@ -172,7 +172,13 @@ Partial Public Class Session
                     NonQuery("DROP INDEX [" & parts.Last() & "]")
                     NonQuery(sql.Replace("[" & parts.Last() & "]", "[" & newName & "]"))
                 ElseIf NonQuery("UPDATE __procedures SET name = '" & newName.Replace("'", "''") & "' WHERE name = '" & parts.Last().Replace("'", "''") & "'") = 0 Then
-                    NonQuery("ALTER TABLE [" & parts.Last() & "] RENAME TO [" & newName & "]")
+                    ' As SQL Server, the rename doesn't look into the views that name the table.
+                    NonQuery("PRAGMA legacy_alter_table = ON")
+                    Try
+                        NonQuery("ALTER TABLE [" & parts.Last() & "] RENAME TO [" & newName & "]")
+                    Finally
+                        NonQuery("PRAGMA legacy_alter_table = OFF")
+                    End Try
                     DateTriggers("[" & newName & "]")
                 End If
                 Out.Message(False, 15477, 10, "Caution: Changing any part of an object name could break scripts and stored procedures.", "sp_rename", 1)
