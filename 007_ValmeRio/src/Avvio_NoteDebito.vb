@@ -134,7 +134,7 @@ Partial Friend Class Avvio_NoteDebito
             MsgBox(S_NonAutorizzato)
             Exit Sub
         End If
-        TreatForms.LoadForm("elaboraForfaitProgetto", True)
+        TreatForms.LoadForm("ElaboraForfait", True)
         Me.Hide()
     End Sub
     Private Sub Command4_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command4.Click
@@ -174,7 +174,7 @@ Partial Friend Class Avvio_NoteDebito
             End If
             Me.Cursor = Cursors.AppStarting
             Ripeti = True
-            TreatForms.LoadForm("NoteDebitoProgettoInser", True)
+            TreatForms.LoadForm("NoteDebitoProgetto", True)
             Me.Hide()
             Me.Cursor = Cursors.Default
         End If

@@ -599,7 +599,7 @@ Partial Module UpdatePrevisionali
 
         ' Year(DataDef) is the cut-off year for both the forecast check and the overwrite steps
         ' below.
-        DataDef = Id_DataBilancio()
+        DataDef = Id_DataBilancio
         ' When no forecast exists for Year(DataDef) and a single project was given, every row of
         ' that project, whatever its anno, has Mese1 to Mese12 overwritten with the actuals. With
         ' no project given this block is skipped, and only the year rule below applies.
