@@ -436,5 +436,47 @@ errore:
         Resume Next
     End Function
 
+    ''' <summary>
+    ''' Set when the conversions take the UN operational rates, the rate source that NuovaApplCambi
+    ''' numbers 5 (CambiUN), in place of InforEuro or Banca d'Italia; False, the program's default,
+    ''' keeps those.
+    ''' </summary>
+    Public S_EsegueCinque As Boolean
+
+    ''' <summary>
+    ''' Column names of the rate tables (CambiInfoEuro, CambiUIC) that the look-ups above read.
+    ''' </summary>
+    Private NotInheritable Class FieldsNameInfoeuro
+        Public Const tasso As String = "Tasso"
+    End Class
+
+    ''' <summary>
+    ''' Cambio with the UN rates: the amount in IsoVal turned into euro through the dollar, with the
+    ''' rates of IsoVal and of the euro valid at iddate (TassoUn, units per dollar). 0 when the
+    ''' currency or the date is missing.
+    ''' </summary>
+    Public Function Cambio5(ByRef IsoVal As String, ByRef importo As Double, ByVal iddate As Object) As Decimal
+        If IsNt(IsoVal) Or IsDate(iddate) = False Or IsNt(iddate) Then Return 0
+        If LCase(IsoVal) Like "euro" Then Return CDec(importo)
+        Return Math.Round(CDec(importo) / CDec(TassoUn(IsoVal, iddate)) * CDec(TassoUn("EUR", iddate)), 2)
+    End Function
+
+    ''' <summary>
+    ''' CambioUIC with the UN rates: the UN table has one rate per currency and date, so it is
+    ''' Cambio5.
+    ''' </summary>
+    Public Function Cambio5UIC(ByRef IsoVal As String, ByRef importo As Double, ByVal iddate As Object) As Decimal
+        Return Cambio5(IsoVal, importo, iddate)
+    End Function
+
+    ''' <summary>
+    ''' T_Cambio with the UN rates: units of IsoVal for one euro at iddate, scaled by 1,000,000 as
+    ''' T_Cambio returns it; 1 for euro.
+    ''' </summary>
+    Public Function T_Cambio5(ByRef IsoVal As String, ByVal iddate As Object) As Decimal
+        If IsNt(IsoVal) Or IsDate(iddate) = False Or IsNt(iddate) Then Return 0
+        If LCase(IsoVal) Like "euro" Then Return 1
+        Return CDec(TassoUn(IsoVal, iddate)) / CDec(TassoUn("EUR", iddate)) * 1000000
+    End Function
 
 End Module

@@ -247,8 +247,8 @@ Partial Friend Class ControlloProceduraAcquisto
 		MyXl.Application.Selection.Merge()
 		xlSheet.Range("A16:I" & Rig).Select()
 		xlSheet.Range("G" & Rig).Activate()
-		MyXl.Application.selectionBorders(Excel.XlBordersIndex.xlDiagonalDown).LineStyle = Excel.Constants.xlNone
-		MyXl.Application.selectionBorders(Excel.XlBordersIndex.xlDiagonalUp).LineStyle = Excel.Constants.xlNone
+		MyXl.Application.Selection.Borders(Excel.XlBordersIndex.xlDiagonalDown).LineStyle = Excel.Constants.xlNone
+		MyXl.Application.Selection.Borders(Excel.XlBordersIndex.xlDiagonalUp).LineStyle = Excel.Constants.xlNone
 
 		With MyXl.Application.Selection.Borders(Excel.XlBordersIndex.xlEdgeLeft)
 			.LineStyle = Excel.XlLineStyle.xlContinuous

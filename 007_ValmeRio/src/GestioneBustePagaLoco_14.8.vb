@@ -1,6 +1,9 @@
 Imports ADODB
 Partial Friend Class GestioneBustePagaLoco_14
 	Inherits System.Windows.Forms.Form
+    ' The head office's base project, on which the net pay, IRPEF, payment and advance rows are
+    ' written, as the correction of a payslip (GestioneBustePagaLocoCorrezione_14) writes them.
+    Const Id_Progetto_Base As Double = 10000001
     ''' <summary>
     ''' Posts one payslip into PartitaDoppia. The pay group is stamped with iii after the first
     ''' AggiornaProgressivoPrimaNota call. It holds the net row on the contact's account, then

@@ -515,5 +515,23 @@ Errori:
         Resume Next
     End Sub
 
+    ''' <summary>
+    ''' The direct rate (CambiDiretti) of the project Id_Progetto for the currency that was in force
+    ''' before Data: the rate of the latest period starting before it; 1 when there is none, as
+    ''' TassoMedioP answers for the Cambi table.
+    ''' </summary>
+    Private Function TassoPrecedente(ByVal C_Valuta As Double, ByVal Data As Date) As Double
+        Apri_Cs()
+        Using Comando As SqlClient.SqlCommand = cs.CreateCommand
+            Comando.CommandText = "SELECT TOP 1 Tasso FROM CambiDiretti WHERE IdProgetto = @IdProgetto AND IdValuta = @IdValuta AND Inizio < @Data ORDER BY Inizio DESC"
+            Comando.Parameters.AddWithValue("@IdProgetto", Id_Progetto)
+            Comando.Parameters.AddWithValue("@IdValuta", C_Valuta)
+            Comando.Parameters.AddWithValue("@Data", Data)
+            Dim Tasso As Object = Comando.ExecuteScalar()
+            cs.Close()
+            If IsNt(Tasso) Then Return 1
+            Return CDbl(Tasso)
+        End Using
+    End Function
 
 End Module

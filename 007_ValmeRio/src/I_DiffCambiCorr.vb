@@ -958,7 +958,7 @@ Errore_Rilevato:
         Call Carica_Badge()
 
 
-        Carica_progetti(DcProgetto)
+        CaricaCBProject(DcProgetto, True)
 
         On Error Resume Next
         ' The working values are reset and refilled from the globals ending in DC and from

@@ -2,6 +2,8 @@ Option Strict Off
 Option Explicit On
 Partial Friend Class I_PD
     Inherits System.Windows.Forms.Form
+    ' The line break between the clauses of the account queries that the F8/F9 keys build.
+    Const ControlloACapo As String = vbCrLf
 
     Private Sub AVCComboSedeAmm_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles ACVComboSedeAmm.SelectionChangeCommitted
         If ACVComboSedeAmm.SelectedValue Is Nothing Then

@@ -3,6 +3,8 @@ Option Explicit On
 Imports System
 Partial Friend Class I_PD
 	Inherits System.Windows.Forms.Form
+	' Set False, beside BPLErrore_Dati, when a payslip date is wrong.
+	Dim ImportoOk As Boolean
 	
 	''' <summary>
 	''' Both bank combos get the same account list: cash groups in mastro 3 and group D.03.I in

@@ -1747,4 +1747,24 @@ L0:
         CostrusciStringa = pStr
 
     End Function
+
+    ''' <summary>
+    ''' The value, or Predefinito when the value is Null (DBNull or Nothing), as Access's Nz.
+    ''' </summary>
+    Public Function Nz(ByVal Valore As Object, ByVal Predefinito As Object) As Object
+        If Valore Is Nothing OrElse IsDBNull(Valore) Then Return Predefinito
+        Return Valore
+    End Function
+
+    ''' <summary>
+    ''' The text without the characters a Windows file name can't hold (\ / : * ? " < > | and the
+    ''' control characters, Null included), for names of files made from project or office names.
+    ''' </summary>
+    Public Function fmtSinNuInter(ByVal Testo As String) As String
+        Dim Risultato As New System.Text.StringBuilder
+        For Each c As Char In Testo
+            If AscW(c) >= 32 AndAlso InStr("\/:*?""<>|", c) = 0 Then Risultato.Append(c)
+        Next
+        Return Risultato.ToString()
+    End Function
 End Module

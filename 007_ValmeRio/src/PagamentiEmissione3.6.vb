@@ -1,5 +1,8 @@
 Partial Friend Class PagamentiEmissione3
     Inherits System.Windows.Forms.Form
+    ' The keyboard characters a payee name can't hold in a bank's SEPA file, whose names take
+    ' only a-z A-Z 0-9 / - ? : ( ) . , ' + and the space.
+    Const ValoriNonConsentiti As String = "!""#$%&*;<=>@[\]^_`{|}~"
 
 
     Private Sub DataCombo1_KeyUp(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles DataCombo1.KeyUp

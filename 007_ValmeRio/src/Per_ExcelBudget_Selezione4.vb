@@ -15,6 +15,8 @@ Partial Module Per_ExcelBudget_Selezione4
 	Dim ColBudget As Integer
 	Dim C_progetto_sede As Short
 	Dim Col As Integer
+	' The last column that Totali_C writes a total formula in.
+	Dim For_Colonne_Formula As Integer
 	Dim Rig As Integer
 	Dim f As Integer
 	Dim titolobreve As String

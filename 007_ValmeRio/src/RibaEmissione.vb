@@ -318,7 +318,7 @@ Partial Friend Class RibaEmissione
         EseguiSqlComm("create view [Estrazioneribadistinta] as (" & sql & ")")
         RefreshLinks()
         Me.Cursor = Cursors.AppStarting
-        AccessReport(Percorso_db, "DistintaStampa", OpenFormType.acViewPreview)
+        AccessReport(Percorso_db, "DistintaStampa", Access.AcView.acViewPreview)
         Me.Cursor = Cursors.Default
 
     End Sub

@@ -206,15 +206,12 @@ Friend Class Ric_banca
         ElseIf eventArgs.KeyCode = System.Windows.Forms.Keys.F18 Then
             On Error Resume Next
 
-            ' The print form receives the query, the table and the grid before it is loaded and
-            ' asked to print.
-            StampaPersonalizzata1.PassaParamOrdinamento = StringaExportDataGrid1
-            StampaPersonalizzata1.Passa_dgv1DataSource = Elenco
-            StampaPersonalizzata1.Passa_dgv1ReadOnly = True
-            StampaPersonalizzata1.Passa_dgv1 = DataGrid1
-
-            LoadForm("StampaPersonalizzata1", True)
-            StampaPersonalizzata1.StampaDataGrid("Anagrafica Sedi Banche")
+            ' The grid print form receives the title and the table, as the ledger views hand
+            ' their grids to it, and previews the print when it shows.
+            PrintDG.Show()
+            PrintDG.Titolo.Text = "Anagrafica Sedi Banche"
+            PrintDG.DGridPrint.ReadOnly = True
+            PrintDG.DGridPrint.DataSource = Elenco
 
 
         End If

@@ -251,5 +251,28 @@ L0:
         Resume Next
     End Sub
 
+    ''' <summary>
+    ''' The quick budget-monitoring sheet: adds a sheet MEP to the open workbook and writes there the
+    ''' project, the period, the office and the currency, then the MEP table that CaricaMepTemp has
+    ''' just filled (one row per budget line with its Mese/Spese pair for each month of the anni
+    ''' years, GlobalBudget, Spent, Unspent) under its column names.
+    ''' </summary>
+    Public Sub XLS_MepRapido(ByVal C_progetto As Double, ByVal anni As Integer, ByVal Dataini As Date, ByVal datafin As Date, ByVal C_Sede As Double, ByVal Valuta As String)
+        Dim Foglio As Object = MyXl.Application.Sheets.Add(After:=MyXl.Application.Sheets(MyXl.Application.Sheets.Count))
+        Foglio.Name = "MEP"
+        FocusSheet("MEP")
+        MyXl.Application.Cells(1, 1).Value = F_TitoloBreve(C_progetto)
+        MyXl.Application.Cells(2, 1).Value = Dataini
+        MyXl.Application.Cells(2, 2).Value = datafin
+        If Not IsNt(C_Sede) Then MyXl.Application.Cells(2, 3).Value = CaricaValore("elencosedi", "città", "idsede", C_Sede)
+        MyXl.Application.Cells(3, 1).Value = Valuta
+        Dim Colonne As New ADODB.Recordset
+        Colonne.Open("SELECT * FROM MEP" & NomePc & " WHERE 1 = 0", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
+        For c As Integer = 0 To Colonne.Fields.Count - 1
+            MyXl.Application.Cells(4, c + 1).Value = Colonne.Fields(c).Name
+        Next
+        Colonne.Close()
+        ExportRsetInXls("A5", "SELECT * FROM MEP" & NomePc)
+    End Sub
 
 End Module

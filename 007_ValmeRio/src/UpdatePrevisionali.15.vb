@@ -343,7 +343,7 @@ Errore:
         sql = sql & vbCrLf & ", BudgetDif numeric(19, 2) NULL"
         cn.Execute(sql)
 
-        LoadCash(C_Progetto)
+        UpdateCash(C_Progetto)
         AmendNullPrev(C_Progetto)
         LoadCashDaPrev(C_Progetto)
         AmendNullPrev(C_Progetto)
