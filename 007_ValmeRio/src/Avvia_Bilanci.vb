@@ -85,4 +85,25 @@ Partial Friend Class Avvia_Bilanci
 
     Dim NomeFile As String
 
+    ''' <summary>
+    ''' Thin borders round and between the cells of row r, columns A to Z (the span of the exports'
+    ''' caption rows, A1:Z5), as the budget exports' FormattaRiga draws a row.
+    ''' </summary>
+    Private Sub FormattaRiga(ByVal r As Double)
+        xlSheet.Range("A" & r & ":Z" & r).Select()
+        For Each Bordo As Microsoft.Office.Interop.Excel.XlBordersIndex In {Microsoft.Office.Interop.Excel.XlBordersIndex.xlEdgeLeft, Microsoft.Office.Interop.Excel.XlBordersIndex.xlEdgeTop, Microsoft.Office.Interop.Excel.XlBordersIndex.xlEdgeBottom, Microsoft.Office.Interop.Excel.XlBordersIndex.xlEdgeRight, Microsoft.Office.Interop.Excel.XlBordersIndex.xlInsideVertical}
+            With MyXl.Application.Selection.Borders(Bordo)
+                .LineStyle = Microsoft.Office.Interop.Excel.XlLineStyle.xlContinuous
+                .Weight = Microsoft.Office.Interop.Excel.XlBorderWeight.xlThin
+            End With
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Fills the first Colonne cells of row r with Excel's palette colour Colore.
+    ''' </summary>
+    Private Sub ColoraRiga(ByVal r As Double, ByVal Colonne As Integer, ByVal Colore As Integer)
+        xlSheet.Range("A" & r & ":" & Lettera(Colonne) & r).Interior.ColorIndex = Colore
+    End Sub
+
 End Class
