@@ -45,7 +45,7 @@ Partial Class Movimenti_OutOfRange
 	'Do not modify it using the code editor.
 	<System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
 		Me.components = New System.ComponentModel.Container()
-		Dim resources As System.Resources.ComponentResourceManager = New System.Resources.ComponentResourceManager(GetType(Movimenti_OutOfRange))
+		Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(Movimenti_OutOfRange))
 		Me.ToolTip1 = New System.Windows.Forms.ToolTip(Me.components)
 		Me.Frame1 = New System.Windows.Forms.GroupBox()
 		Me.DCValute = New System.Windows.Forms.ComboBox()

@@ -12,7 +12,7 @@ Partial Friend Class Movimenti_mastri_trasf
         Back_Form()
     End Sub
 
-    Private Sub Command16_Click(sender As Object, e As EventArgs)
+    Private Sub Command16_Click(sender As Object, e As EventArgs) Handles Command16.Click
         ITA = "Incasso in loco ?"
         ENG = "Cash on field ?"
         ESP = "¿Recolección en el lugar?"
@@ -40,7 +40,7 @@ Partial Friend Class Movimenti_mastri_trasf
 
     End Sub
 
-    Private Sub Command40_Click(sender As Object, e As EventArgs)
+    Private Sub Command40_Click(sender As Object, e As EventArgs) Handles Command40.Click
         Id_Transferhq = 0
         Id_Progetto = 0
         N_transizione = 0
@@ -52,7 +52,7 @@ Partial Friend Class Movimenti_mastri_trasf
         Me.Hide()
     End Sub
 
-    Private Sub Command70_Click(sender As Object, e As EventArgs)
+    Private Sub Command70_Click(sender As Object, e As EventArgs) Handles Command70.Click
         Id_Transferhq = 0
         Id_Progetto = 0
         N_transizione = 0
@@ -65,7 +65,7 @@ Partial Friend Class Movimenti_mastri_trasf
         Me.Hide()
     End Sub
 
-    Private Sub Command21_Click(sender As Object, e As EventArgs)
+    Private Sub Command21_Click(sender As Object, e As EventArgs) Handles Command21.Click
         Id_Transferhq = 0
         Id_Progetto = 0
         N_transizione = 0
@@ -75,7 +75,7 @@ Partial Friend Class Movimenti_mastri_trasf
         Me.Hide()
     End Sub
 
-    Private Sub Button3_Click(sender As Object, e As EventArgs)
+    Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
         Id_Transferhq = 0
         Id_Progetto = 0
         N_transizione = 0
@@ -87,7 +87,7 @@ Partial Friend Class Movimenti_mastri_trasf
 
     End Sub
 
-    Private Sub Command28_Click(sender As Object, e As EventArgs)
+    Private Sub Command28_Click(sender As Object, e As EventArgs) Handles Command28.Click
         ' Only office 1 can open the correction form, and any other office exits without a
         ' message. Unlike the other buttons, only Id_Progetto is cleared here.
         If Id_SedeGlobale <> 1 Then Exit Sub
@@ -101,7 +101,7 @@ Partial Friend Class Movimenti_mastri_trasf
         Me.Hide()
     End Sub
 
-    Private Sub Command41_Click(sender As Object, e As EventArgs)
+    Private Sub Command41_Click(sender As Object, e As EventArgs) Handles Command41.Click
         Id_Transferhq = 0
         Id_Progetto = 0
         N_transizione = 0
@@ -113,7 +113,7 @@ Partial Friend Class Movimenti_mastri_trasf
         Me.Hide()
     End Sub
 
-    Private Sub Button2_Click(sender As Object, e As EventArgs)
+    Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
         Id_Transferhq = 0
         Id_Progetto = 0
         N_transizione = 0
@@ -129,7 +129,7 @@ Partial Friend Class Movimenti_mastri_trasf
         Me.Hide()
     End Sub
 
-    Private Sub Button1_Click(sender As Object, e As EventArgs)
+    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         Id_Transferhq = 0
         Id_Progetto = 0
         N_transizione = 0
@@ -141,7 +141,7 @@ Partial Friend Class Movimenti_mastri_trasf
         Me.Hide()
     End Sub
 
-    Private Sub Button4_Click(sender As Object, e As EventArgs)
+    Private Sub Button4_Click(sender As Object, e As EventArgs) Handles Button4.Click
         Id_Transferhq = 0
         Id_Progetto = 0
         N_transizione = 0
@@ -153,7 +153,7 @@ Partial Friend Class Movimenti_mastri_trasf
         Me.Hide()
     End Sub
 
-    Private Sub Command42_Click(sender As Object, e As EventArgs)
+    Private Sub Command42_Click(sender As Object, e As EventArgs) Handles Command42.Click
         Id_Transferhq = 0
         Id_Progetto = 0
         N_transizione = 0
@@ -405,7 +405,7 @@ Partial Friend Class Movimenti_mastri_trasf
     End Function
 
 
-    Private Sub Button5_Click(sender As Object, e As EventArgs)
+    Private Sub Button5_Click(sender As Object, e As EventArgs) Handles Button5.Click
         ' Clearing every option sends the query to the branch that lists all transfer forms.
         ' Totals are then recalculated for the full set.
         On Error Resume Next

@@ -141,7 +141,7 @@ Partial Class Project
                                                                         ' Answering No stops the save here; whatever already
                                                                         ' ran above, including SalvataggioNew, is not
                                                                         ' undone.
-                                                                        If MsgBox(S_QReplaceBudget(), MsgBoxStyle.YesNo + MsgBoxStyle.Question) = MsgBoxResult.No Then
+                                                                        If MsgBox(S_AskEsisteSostituisco(), MsgBoxStyle.YesNo + MsgBoxStyle.Question) = MsgBoxResult.No Then
                                                                             MsgBox(S_InfoNonSalvo())
                                                                             Number.Focus()
                                                                             Exit Sub

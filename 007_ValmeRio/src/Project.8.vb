@@ -47,7 +47,7 @@ Partial Friend Class Project
                             .Fields("IdData").Value = D
                             .Fields("KindOfReport").Value = "Report"
                             .Update()
-                            D = DateAdd(DateInterval.Month, Report.Text, D)
+                            D = DateAdd(DateInterval.Month, CDbl(Report.Text), D)
                             If D >= IdDateProroga.Text And Flag = False Then
                                 D = IdDateProroga.Text
                                 Flag = True
@@ -64,7 +64,7 @@ Partial Friend Class Project
                             Dim D As Date
                             Dim Flag As Boolean = False
                             D = .Fields("IdData").Value
-                            D = DateAdd(DateInterval.Month, Report.Text, D)
+                            D = DateAdd(DateInterval.Month, CDbl(Report.Text), D)
                             If D >= IdDateProroga.Text And Flag = False Then
                                 D = IdDateProroga.Text
                                 Flag = True
@@ -79,7 +79,7 @@ Partial Friend Class Project
                                 .Fields("IdData").Value = D
                                 .Fields("KindOfReport").Value = "Report"
                                 .Update()
-                                D = DateAdd(DateInterval.Month, Report.Text, D)
+                                D = DateAdd(DateInterval.Month, CDbl(Report.Text), D)
                                 If D >= IdDateProroga.Text And Flag = False Then
                                     D = IdDateProroga.Text
                                     Flag = True
@@ -145,7 +145,7 @@ errore1:
                 .MoveLast()
                 If .RecordCount < 12 Then
                     Dd = .Fields("IdData").Value
-                    Dd = DateAdd(DateInterval.Month, Report.Text, Dd)
+                    Dd = DateAdd(DateInterval.Month, CDbl(Report.Text), Dd)
                     ' Day 0 of the next month is the last day of this month, so a date in April
                     ' becomes the 30th. Only the first generated date is moved to month end; later
                     ' ones add the interval to it.
@@ -164,7 +164,7 @@ errore1:
                         .Fields("IdData").Value = Dd
                         .Fields("KindOfReport").Value = "Report"
                         .Update()
-                        Dd = DateAdd(DateInterval.Month, Report.Text, Dd)
+                        Dd = DateAdd(DateInterval.Month, CDbl(Report.Text), Dd)
                         If Dd > IdDateProroga.Text And Flag = False Then
                             Dd = IdDateProroga.Text
                             Flag = True
@@ -173,7 +173,7 @@ errore1:
                 End If
             Else
                 Dd = Iddatestart.Text
-                Dd = DateAdd(DateInterval.Month, Report.Text, Dd)
+                Dd = DateAdd(DateInterval.Month, CDbl(Report.Text), Dd)
                 ' With an empty series the first due date is one interval after the start. A
                 ' January start with Report = 3 gives an April date, or the last day of April when
                 ' CheckBox4 is checked.
@@ -190,7 +190,7 @@ errore1:
                     .Fields("IdData").Value = Dd
                     .Fields("KindOfReport").Value = "Report"
                     .Update()
-                    Dd = DateAdd(DateInterval.Month, Report.Text, Dd)
+                    Dd = DateAdd(DateInterval.Month, CDbl(Report.Text), Dd)
                     If Dd > IdDateProroga.Text And Flag = False Then
                         Dd = IdDateProroga.Text
                         Flag = True
