@@ -71,7 +71,7 @@ Partial Friend Class MovimentiFiltri_PdExtra
         ' The id is stored before the text is set, and focus moves on only when the stored id is
         ' set.
         C_SedeCompetenza = DCSedeComp.SelectedValue
-        DCSedeComp.Text = DCSedeComp.SelectedItem.ToString
+        DCSedeComp.Text = DCSedeComp.GetItemText(DCSedeComp.SelectedItem)
         If IsNt(C_SedeCompetenza) Then Exit Sub
 
         DCSedeAmm.Focus()
@@ -123,7 +123,7 @@ Partial Friend Class MovimentiFiltri_PdExtra
     Private Sub DCSedeAmm_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DCSedeAmm.SelectionChangeCommitted
         If DCSedeAmm.SelectedValue Is Nothing Then Exit Sub
         C_SedeAmm = DCSedeAmm.SelectedValue
-        DCSedeAmm.Text = DCSedeAmm.SelectedItem.ToString
+        DCSedeAmm.Text = DCSedeAmm.GetItemText(DCSedeAmm.SelectedItem)
         If IsNt(C_SedeAmm) Then Exit Sub
         Command2.Focus()
     End Sub
@@ -240,7 +240,7 @@ Partial Friend Class MovimentiFiltri_PdExtra
     Private Sub ComboBox1_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox1.SelectionChangeCommitted
         If ComboBox1.SelectedValue Is Nothing Then Exit Sub
         C_SedeFiltra = ComboBox1.SelectedValue
-        ComboBox1.Text = ComboBox1.SelectedItem.ToString
+        ComboBox1.Text = ComboBox1.GetItemText(ComboBox1.SelectedItem)
         If IsNt(C_SedeFiltra) Then Exit Sub
         DCSedeAmm.Focus()
 

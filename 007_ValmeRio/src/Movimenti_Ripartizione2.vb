@@ -249,7 +249,7 @@ ControllaExport:
         If DataCombo2.SelectedValue Is Nothing Then Exit Sub
         C_Sede = 0
         C_Sede = DataCombo2.SelectedValue
-        DataCombo2.Text = DataCombo2.SelectedItem.ToString
+        DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
 
     End Sub
     Private Sub DataCombo2_Enter(eventSender As Object, eventArgs As EventArgs) Handles DataCombo2.Enter
@@ -261,7 +261,7 @@ ControllaExport:
         If DataCombo1.SelectedValue Is Nothing Then Exit Sub
         C_Progetto = 0
         C_Progetto = DataCombo1.SelectedValue
-        DataCombo1.Text = DataCombo1.SelectedItem.ToString
+        DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem)
 
     End Sub
     Private Sub DataCombo1_Enter(eventSender As Object, eventArgs As EventArgs) Handles DataCombo1.Enter

@@ -25,7 +25,7 @@ Partial Friend Class Movimenti_contoImport
         End If
         ' The chosen account becomes C_Conto, and the budget figures are recomputed at once.
         C_Conto = DataCombo2.SelectedValue
-        DataCombo2.Text = DataCombo2.SelectedItem.ToString
+        DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
         Calcola_Totale()
     End Sub
     Private Sub DataCombo2_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DataCombo2.Enter

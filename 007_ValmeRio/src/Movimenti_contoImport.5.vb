@@ -157,7 +157,7 @@ Partial Friend Class Movimenti_contoImport
         C_Valuta = DCValute.SelectedValue
 
 
-        DCValute.Text = DCValute.SelectedItem.ToString
+        DCValute.Text = DCValute.GetItemText(DCValute.SelectedItem)
         Ridimensiona()
     End Sub
 

@@ -64,7 +64,7 @@ Partial Friend Class Movimenti_conto_1_14
         On Error Resume Next
         Id_FiltraC = DataCombo3.SelectedValue
 
-        DataCombo3.Text = DataCombo3.SelectedItem.ToString
+        DataCombo3.Text = DataCombo3.GetItemText(DataCombo3.SelectedItem)
         Ridimensiona()
     End Sub
 
@@ -93,7 +93,7 @@ Partial Friend Class Movimenti_conto_1_14
     Private Sub DataCombo8_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataCombo8.SelectionChangeCommitted
         If DataCombo8.SelectedValue Is Nothing Then Exit Sub
         C_Badge = DataCombo8.SelectedValue
-        DataCombo8.Text = DataCombo8.SelectedItem.ToString
+        DataCombo8.Text = DataCombo8.GetItemText(DataCombo8.SelectedItem)
         ' The badge string is derived from the chosen badge ID and kept alongside it for
         ' filtering.
         S_Badge = Funzioni_leggi_conto_fornitori.F_Badge(C_Badge)
@@ -137,7 +137,7 @@ Partial Friend Class Movimenti_conto_1_14
 
         ' Picking an account sets its linked group at once, then moves the user on to the contact.
         Id_Conto_Nuovo = DCBItem.SelectedValue
-        DCBItem.Text = DCBItem.SelectedItem.ToString
+        DCBItem.Text = DCBItem.GetItemText(DCBItem.SelectedItem)
         Id_Gruppo_Nuovo = Conto_Collegato(Id_Conto_Nuovo)
 
         DataCombo5.Focus()
@@ -244,7 +244,7 @@ Partial Friend Class Movimenti_conto_1_14
         If DataCombo1.SelectedValue Is Nothing Then Exit Sub
         On Error Resume Next
         C_Progetto = DataCombo1.SelectedValue
-        DataCombo1.Text = DataCombo1.SelectedItem.ToString
+        DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem)
         If IsNt(C_Progetto) Then Exit Sub
         ' Projects with an ID above 10000001 take their competence branch from the project, and
         ' that combo ends up locked. Any other project clears both branches and leaves DataCombo2
@@ -320,7 +320,7 @@ Partial Friend Class Movimenti_conto_1_14
     Private Sub DCValute_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DCValute.SelectionChangeCommitted
         If DCValute.SelectedValue Is Nothing Then Exit Sub
         C_Valuta = DCValute.SelectedValue
-        DCValute.Text = DCValute.SelectedItem.ToString
+        DCValute.Text = DCValute.GetItemText(DCValute.SelectedItem)
 
         Ridimensiona()
     End Sub

@@ -85,7 +85,7 @@ errore:
         ' the project's own site, whatever was picked.
         If C_Progetto = 10000001 Then
             C_SedeCompetenza_Nuova = DataCombo2.SelectedValue
-            DataCombo2.Text = DataCombo2.SelectedItem.ToString
+            DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
         Else
             C_SedeCompetenza_Nuova = Sede_progetto(C_Progetto)
         End If
@@ -98,7 +98,7 @@ errore:
     Private Sub DataCombo4_SelectionChangeCommitted(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DataCombo4.SelectionChangeCommitted
         If DataCombo4.SelectedValue Is Nothing = True Then Exit Sub
         C_SedeAmm_Nuova = DataCombo4.SelectedValue
-        DataCombo4.Text = DataCombo4.SelectedItem.ToString
+        DataCombo4.Text = DataCombo4.GetItemText(DataCombo4.SelectedItem)
         DCBItem.Focus()
     End Sub
     Private Sub DataCombo4_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles DataCombo4.KeyPress
@@ -108,7 +108,7 @@ errore:
         If DataCombo7.SelectedValue Is Nothing = True Then Exit Sub
         On Error Resume Next
         Id_FiltraI = DataCombo7.SelectedValue
-        DataCombo7.Text = DataCombo7.SelectedItem.ToString
+        DataCombo7.Text = DataCombo7.GetItemText(DataCombo7.SelectedItem)
 
         Ridimensiona()
     End Sub
@@ -137,7 +137,7 @@ errore:
         If DataCombo6.SelectedValue Is Nothing = True Then Exit Sub
         On Error Resume Next
         Id_FiltraA = DataCombo6.SelectedValue
-        DataCombo6.Text = DataCombo6.SelectedItem.ToString
+        DataCombo6.Text = DataCombo6.GetItemText(DataCombo6.SelectedItem)
 
         Ridimensiona()
     End Sub
@@ -158,7 +158,7 @@ errore:
             Exit Sub
         Else
             Id_Contatto_Nuovo = DataCombo5.SelectedValue
-            DataCombo5.Text = DataCombo5.SelectedItem.ToString
+            DataCombo5.Text = DataCombo5.GetItemText(DataCombo5.SelectedItem)
             If IsNt(Id_Contatto_Nuovo) = False Then
                 ' When the current account uses badges, the contact is not resolved to accounts.
                 ' N_Badge is emptied and focus goes straight to Command2.

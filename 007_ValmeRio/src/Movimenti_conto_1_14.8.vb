@@ -443,7 +443,7 @@ L0:
         If ComboBox1.SelectedValue Is Nothing Then Exit Sub
         On Error Resume Next
         Id_FiltraP = ComboBox1.SelectedValue
-        ComboBox1.Text = ComboBox1.SelectedItem.ToString
+        ComboBox1.Text = ComboBox1.GetItemText(ComboBox1.SelectedItem)
         Ridimensiona()
         DataCombo3.Focus()
     End Sub

@@ -8,7 +8,7 @@ Partial Friend Class Movimenti_mastri_trasf
         ' Project and branch exclude each other: choosing one resets the other to 0.
         C_Sede = 0#
         C_Progetto = DataCombo1.SelectedValue
-        DataCombo1.Text = DataCombo1.SelectedItem.ToString
+        DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem)
         RadioButton1.Checked = False
         RadioButton2.Checked = False
         C_Valuta = 0#
@@ -46,7 +46,7 @@ Partial Friend Class Movimenti_mastri_trasf
 
         C_Progetto = 0#
         C_Sede = DataCombo2.SelectedValue
-        DataCombo2.Text = DataCombo2.SelectedItem.ToString
+        DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
         RadioButton1.Checked = False
         RadioButton2.Checked = False
         C_Valuta = 0#

@@ -283,7 +283,7 @@ Partial Friend Class Movimenti_mastri_trasf
         ' A commit with no selected value leaves C_SedeAmm at its previous value.
         If DataSedeAmm.SelectedValue Is Nothing Then Exit Sub
         C_SedeAmm = DataSedeAmm.SelectedValue
-        DataSedeAmm.Text = DataSedeAmm.SelectedItem.ToString
+        DataSedeAmm.Text = DataSedeAmm.GetItemText(DataSedeAmm.SelectedItem)
         If Not IsNothing.IsNt(C_SedeAmm) Then
 
         End If
@@ -311,7 +311,7 @@ Partial Friend Class Movimenti_mastri_trasf
         If DCValute.SelectedValue Is Nothing Then Exit Sub
 
         C_Valuta = DCValute.SelectedValue
-        DCValute.Text = DCValute.SelectedItem.ToString
+        DCValute.Text = DCValute.GetItemText(DCValute.SelectedItem)
     End Sub
 
 

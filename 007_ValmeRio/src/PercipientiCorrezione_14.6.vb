@@ -311,7 +311,7 @@ Partial Friend Class PercipientiCorrezione_14
             ' The selected value is kept as the withholding account and saved to the temporary
             ' lines at once.
             ArrContoIrpef = DcRitenuta.SelectedValue
-            DcRitenuta.Text = DcRitenuta.SelectedItem.ToString
+            DcRitenuta.Text = DcRitenuta.GetItemText(DcRitenuta.SelectedItem)
             SalvataggioIrpefTemp()
             Command2.Focus()
 
@@ -351,7 +351,7 @@ Partial Friend Class PercipientiCorrezione_14
             ' Only a committed selection changes the currency. The description is then re-read
             ' from valute by id.
             C_Valuta = DCValute.SelectedValue
-            DCValute.Text = DCValute.SelectedItem.ToString
+            DCValute.Text = DCValute.GetItemText(DCValute.SelectedItem)
             If IsNt(C_Valuta) = False Then
                 DCValute.Text = CaricaValore("valute", "descrizione", "id", C_Valuta)
                 On Error Resume Next
@@ -423,7 +423,7 @@ Partial Friend Class PercipientiCorrezione_14
             ' 0x80000005 is the OLE system window colour, which clears the red warning set on Tab.
             DCBItem.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
             Cd_conto = DCBItem.SelectedValue
-            DCBItem.Text = DCBItem.SelectedItem.ToString
+            DCBItem.Text = DCBItem.GetItemText(DCBItem.SelectedItem)
             ' The linked expense account follows the chosen account and is refreshed on every
             ' selection.
             C_spese = Conto_Collegato(Cd_conto)

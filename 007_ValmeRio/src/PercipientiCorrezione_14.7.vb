@@ -59,7 +59,7 @@ Partial Class PercipientiCorrezione_14
 		If ComboSede.SelectedValue Is Nothing Then : Exit Sub
 		End If
 		C_SedeCompetenza = ComboSede.SelectedValue
-		ComboSede.Text = ComboSede.SelectedItem.ToString
+		ComboSede.Text = ComboSede.GetItemText(ComboSede.SelectedItem)
 
 		Prepara_inserimento()
 
@@ -103,7 +103,7 @@ Partial Class PercipientiCorrezione_14
 		If ComboSedeAmm.SelectedValue Is Nothing Then : Exit Sub
 		End If
 		C_SedeAmm = ComboSedeAmm.SelectedValue
-		ComboSedeAmm.Text = ComboSedeAmm.SelectedItem.ToString
+		ComboSedeAmm.Text = ComboSedeAmm.GetItemText(ComboSedeAmm.SelectedItem)
 
 		If Not IsNothing.IsNt(C_SedeAmm) Then
 			NrPr.Focus()
@@ -215,7 +215,7 @@ Partial Class PercipientiCorrezione_14
 			' sono sull'ultima riga
 			' mi metto sulla riga vuota e controllo se c'è un testo nella casella di testo
 			C_Contatto = DataCombo1.SelectedValue
-			DataCombo1.Text = DataCombo1.SelectedItem.ToString
+			DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem)
 
 			If Not IsNothing.IsNt(C_Contatto) Then
         'irpef

@@ -299,7 +299,7 @@ Partial Friend Class PercipientiCorrezione_14
 		End If
 		
 		C_ProgettoRendiconto = DcProgetto.SelectedValue
-		DcProgetto.Text = DcProgetto.SelectedItem.ToString
+		DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
 		
 		On Error Resume Next
 		

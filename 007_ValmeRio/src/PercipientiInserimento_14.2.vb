@@ -270,7 +270,7 @@ Partial Friend Class PercipientiInserimento_14
         End If
 
         ArrContoIrpef = DcRitenuta.SelectedValue
-        DcRitenuta.Text = DcRitenuta.SelectedItem.ToString()
+        DcRitenuta.Text = DcRitenuta.GetItemText(DcRitenuta.SelectedItem)
 
         SalvataggioIrpefTemp()
         ImpIrpef.Focus()
@@ -334,7 +334,7 @@ Partial Friend Class PercipientiInserimento_14
         ' Restores the normal background after the Tab check below has turned it to &HFF.
         DCBItem.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
         Cd_conto = DCBItem.SelectedValue
-        DCBItem.Text = DCBItem.SelectedItem.ToString()
+        DCBItem.Text = DCBItem.GetItemText(DCBItem.SelectedItem)
 
         ' C_spese is refreshed from the account linked to the chosen item each time the item
         ' changes.
@@ -438,7 +438,7 @@ Partial Friend Class PercipientiInserimento_14
         End If
 
         C_SedeCompetenza = ComboSede.SelectedValue
-        ComboSede.Text = ComboSede.SelectedItem.ToString()
+        ComboSede.Text = ComboSede.GetItemText(ComboSede.SelectedItem)
 
         ' Prepara_inserimento runs before the administrative office is defaulted.
         Prepara_inserimento()
@@ -486,7 +486,7 @@ Partial Friend Class PercipientiInserimento_14
         End If
 
         C_SedeAmm = ComboSedeAmm.SelectedValue
-        ComboSedeAmm.Text = ComboSedeAmm.SelectedItem.ToString()
+        ComboSedeAmm.Text = ComboSedeAmm.GetItemText(ComboSedeAmm.SelectedItem)
 
         If Not IsNt(C_SedeAmm) Then
             NrPr.Focus()

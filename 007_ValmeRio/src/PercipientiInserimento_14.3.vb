@@ -243,7 +243,7 @@ Partial Friend Class PercipientiInserimento_14
         If DataCombo1.SelectedValue Is Nothing Then
         Else
             C_Contatto = DataCombo1.SelectedValue
-            DataCombo1.Text = DataCombo1.SelectedItem.ToString
+            DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem)
 
             If IsNt(C_Contatto) = False Then
 

@@ -156,7 +156,7 @@ Partial Friend Class PercipientiInserimento_14
         If DcProgetto.SelectedValue Is Nothing Then Exit Sub
         C_ProgettoRendiconto = DcProgetto.SelectedValue
 
-        DcProgetto.Text = DcProgetto.SelectedItem.ToString
+        DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
         On Error Resume Next
         If IsNt(C_ProgettoRendiconto) = False Then
             ' When the dates fall outside the project, the project is dropped and focus goes back

@@ -32,7 +32,7 @@ Friend Class PercipientiPagamenti
         If DCBItem.SelectedValue Is Nothing Then Exit Sub
         ' C_IdConto is the bank account used for the net row and the payment log.
         C_IdConto = CDbl(DCBItem.SelectedValue)
-        DCBItem.Text = DCBItem.SelectedItem.ToString()
+        DCBItem.Text = DCBItem.GetItemText(DCBItem.SelectedItem)
         DataGrid1.Focus()
     End Sub
     Private Sub DCBItem_Enter(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles DCBItem.Enter

@@ -85,7 +85,7 @@ Partial Friend Class Project
     Private Sub AxDataCombo1_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles AxDataCombo1.SelectionChangeCommitted
         If AxDataCombo1.SelectedValue Is Nothing Then Exit Sub
         C_settore = AxDataCombo1.SelectedValue
-        AxDataCombo1.Text = AxDataCombo1.SelectedItem.ToString
+        AxDataCombo1.Text = AxDataCombo1.GetItemText(AxDataCombo1.SelectedItem)
         DCProgetto.Focus()
     End Sub
 
@@ -93,7 +93,7 @@ Partial Friend Class Project
     Private Sub DCProgetto_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles DCProgetto.SelectionChangeCommitted
         If DCProgetto.SelectedValue Is Nothing Then Exit Sub
         C_ProgettoPrincipale = DCProgetto.SelectedValue
-        DCProgetto.Text = DCProgetto.SelectedItem.ToString
+        DCProgetto.Text = DCProgetto.GetItemText(DCProgetto.SelectedItem)
     End Sub
 
     Private Sub DCProgetto_Enter(sender As Object, e As EventArgs) Handles DCProgetto.Enter
@@ -111,7 +111,7 @@ Partial Friend Class Project
     Private Sub DcAreaBil_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles DcAreaBil.SelectionChangeCommitted
         If DcAreaBil.SelectedValue Is Nothing Then Exit Sub
         C_Area = DcAreaBil.SelectedValue
-        DcAreaBil.Text = DcAreaBil.SelectedItem.ToString
+        DcAreaBil.Text = DcAreaBil.GetItemText(DcAreaBil.SelectedItem)
     End Sub
 
     Private Sub DcAreaBil_Enter(sender As Object, e As EventArgs) Handles DcAreaBil.Enter
@@ -129,7 +129,7 @@ Partial Friend Class Project
     Private Sub DcFinanziatore_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles DcFinanziatore.SelectionChangeCommitted
         If DcFinanziatore.SelectedValue Is Nothing Then Exit Sub
         C_finanziatore = DcFinanziatore.SelectedValue
-        DcFinanziatore.Text = DcFinanziatore.SelectedItem.ToString
+        DcFinanziatore.Text = DcFinanziatore.GetItemText(DcFinanziatore.SelectedItem)
         tipo.Text = CaricaValore("Finanziatore", "type", "idFinanziatore", C_finanziatore)
     End Sub
 

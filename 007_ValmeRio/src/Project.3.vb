@@ -34,7 +34,7 @@ Partial Friend Class Project
 		End If
 
 		C_SedeSecondaria = DataCombo2.SelectedValue
-		DataCombo2.Text = DataCombo2.SelectedItem.ToString
+		DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
 		SalvaSedeSecondaria()
 
 	End Sub
@@ -296,7 +296,7 @@ Partial Friend Class Project
 			End If
 		End If
 
-		DataCombo1.Text = DataCombo1.SelectedItem.ToString
+		DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem)
 		DataComboStato.Focus()
 
 
@@ -350,7 +350,7 @@ Partial Friend Class Project
 		End If
 
 		C_Valuta = DataCombo3.SelectedValue
-		DataCombo3.Text = DataCombo3.SelectedItem.ToString
+		DataCombo3.Text = DataCombo3.GetItemText(DataCombo3.SelectedItem)
 
 		If IsDBNull(C_Quale) Then
 			C_Quale = 0
@@ -391,7 +391,7 @@ Partial Friend Class Project
 		End If
 
 		C_Quale = DcQuale.SelectedValue
-		DcQuale.Text = DcQuale.SelectedItem.ToString
+		DcQuale.Text = DcQuale.GetItemText(DcQuale.SelectedItem)
 		ProjectLocation.Focus()
 
 	End Sub
@@ -458,7 +458,7 @@ Partial Friend Class Project
 		End If
 
 		C_Stato = DataComboStato.SelectedValue
-		DataComboStato.Text = DataComboStato.SelectedItem.ToString
+		DataComboStato.Text = DataComboStato.GetItemText(DataComboStato.SelectedItem)
 		DataCombo3.Focus()
 	End Sub
 	Private Sub DataComboStato_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DataComboStato.Enter

@@ -152,7 +152,7 @@ Friend Class S_Partita_doppia_Avere
             Exit Sub
         End If
         C_fornitore_2 = DataCombo3.SelectedValue
-        DataCombo3.Text = DataCombo3.SelectedItem.ToString
+        DataCombo3.Text = DataCombo3.GetItemText(DataCombo3.SelectedItem)
         Command1.Enabled = True
         Command1.Focus()
     End Sub
@@ -273,7 +273,7 @@ Friend Class S_Partita_doppia_Avere
         End If
         On Error Resume Next
         C_conto_2 = DCBItem.SelectedValue
-        DCBItem.Text = DCBItem.SelectedItem.ToString
+        DCBItem.Text = DCBItem.GetItemText(DCBItem.SelectedItem)
         C_IdGruppo_2 = Conto_Collegato(C_conto_2)
         If Not IsNt(C_conto_2) Then
             Variabile_passaggio = C_conto_2
@@ -411,7 +411,7 @@ fine:
             Exit Sub
         End If
         C_SedeCompetenza = ComboSede.SelectedValue
-        ComboSede.Text = ComboSede.SelectedItem.ToString
+        ComboSede.Text = ComboSede.GetItemText(ComboSede.SelectedItem)
         If IsNt(Id_SedeAmm) Then
             Id_SedeAmm = Id_SedeGlobale
         End If
@@ -452,7 +452,7 @@ fine:
         Me.Cursor = System.Windows.Forms.Cursors.Default
 
         C_progetto_2 = DcProgetto.SelectedValue
-        DcProgetto.Text = DcProgetto.SelectedItem.ToString
+        DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
         Dim x As Double
         If Not IsNt(C_progetto_2) And C_progetto_2 > 10000001 Then
             x = Sede_progetto(C_progetto_2)
@@ -473,7 +473,7 @@ fine:
             Exit Sub
         End If
         Id_SedeAmm = ComboSedeAmm.SelectedValue
-        ComboSedeAmm.Text = ComboSedeAmm.SelectedItem.ToString
+        ComboSedeAmm.Text = ComboSedeAmm.GetItemText(ComboSedeAmm.SelectedItem)
         If Not IsNt(Id_SedeAmm) Then Data.Focus()
 
     End Sub

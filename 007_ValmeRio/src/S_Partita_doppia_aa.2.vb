@@ -410,7 +410,7 @@ Partial Friend Class S_Partita_doppia_aa
 			Exit Sub
 		End If
 		C_Contatto = DataCombo2.SelectedValue
-		DataCombo2.Text = DataCombo2.SelectedItem.ToString
+		DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
         ' Description is enabled only after a contact is committed here.
         Description.Enabled = True
         Description.Focus()

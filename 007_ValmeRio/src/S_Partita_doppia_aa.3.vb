@@ -249,7 +249,7 @@ Partial Friend Class S_Partita_doppia_aa
         ' No selected value means nothing was chosen; reading it would fail.
         If ComboSede.SelectedValue Is Nothing Then Exit Sub 'questo serve per evitare errori
         C_SedeCompetenza = ComboSede.SelectedValue()
-        ComboSede.Text = ComboSede.SelectedItem.ToString()
+        ComboSede.Text = ComboSede.GetItemText(ComboSede.SelectedItem)
 
         ' The administrative site defaults to the cost site only when none is set yet.
         If IsNt(Id_SedeAmm) And Not IsNt(C_SedeCompetenza) Then Id_SedeAmm = C_SedeCompetenza
@@ -348,7 +348,7 @@ Partial Friend Class S_Partita_doppia_aa
     Private Sub DCBitem_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DCBItem.SelectionChangeCommitted
         If DCBItem.SelectedValue Is Nothing Then Exit Sub
         C_Conto = DCBItem.SelectedValue()
-        DCBItem.Text = DCBItem.SelectedItem.ToString()
+        DCBItem.Text = DCBItem.GetItemText(DCBItem.SelectedItem)
         ' The group depends on the account and must be refreshed before IdContoLeggi reads it.
         C_IdGruppo_1 = Conto_Collegato(C_Conto)
         If Not IsNt(C_Conto) Then

@@ -72,7 +72,7 @@ Partial Friend Class S_Partita_doppia_aa
         Me.Cursor = Cursors.Default
         C_progetto_2 = DcProgetto.SelectedValue
 
-        DcProgetto.Text = DcProgetto.SelectedItem.ToString
+        DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
 
         ' Only project ids above 10000001 look up the project's branch. For other ids ComboSede
         ' and Id_SedeAmm are left as they were.
@@ -175,7 +175,7 @@ salta:
         End If
         Id_SedeAmm = ComboSedeAmm.SelectedValue
 
-        ComboSedeAmm.Text = ComboSedeAmm.SelectedItem.ToString
+        ComboSedeAmm.Text = ComboSedeAmm.GetItemText(ComboSedeAmm.SelectedItem)
 
         If Not IsNothing.IsNt(Id_SedeAmm) Then
 
@@ -595,7 +595,7 @@ salta:
         End If
         C_Valuta = DataCombo4.SelectedValue
 
-        DataCombo4.Text = DataCombo4.SelectedItem.ToString
+        DataCombo4.Text = DataCombo4.GetItemText(DataCombo4.SelectedItem)
 
         If Not IsNothing.IsNt(C_Valuta) Then
 

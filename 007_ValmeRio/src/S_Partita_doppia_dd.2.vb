@@ -360,7 +360,7 @@ Partial Friend Class S_Partita_doppia_dd
         ' With nothing selected the current competence site is kept.
         If ComboSede.SelectedValue Is Nothing Then Exit Sub
         C_SedeCompetenza = ComboSede.SelectedValue
-        ComboSede.Text = ComboSede.SelectedItem.ToString
+        ComboSede.Text = ComboSede.GetItemText(ComboSede.SelectedItem)
         ' The administrative site copies the competence site only while it is unset, so a later
         ' competence change never overwrites it.
         If IsNt(Id_sedeAmm) And Not IsNt(C_SedeCompetenza) Then

@@ -50,7 +50,7 @@ Partial Friend Class S_Partita_doppia_dd
 	Private Sub DataCombo2_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DataCombo2.SelectionChangeCommitted
 		If DataCombo2.SelectedValue Is Nothing Then Exit Sub
 		C_Contatto = DataCombo2.SelectedValue
-		DataCombo2.Text = DataCombo2.SelectedItem.ToString
+		DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
 		' Replaces the list text with the company name alone, without the badge suffix.
 		DataCombo2.Text = CaricaValore("contatti", "nomesocietà", "idcontatto", C_Contatto)
 
@@ -264,7 +264,7 @@ Partial Friend Class S_Partita_doppia_dd
 	Private Sub DCBitem_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DCBItem.SelectionChangeCommitted
 		If DCBItem.SelectedValue Is Nothing Then Exit Sub
 		C_Conto = DCBItem.SelectedValue
-		DCBItem.Text = DCBItem.SelectedItem.ToString
+		DCBItem.Text = DCBItem.GetItemText(DCBItem.SelectedItem)
 		' The group must be refreshed before IdContoLeggi reads it below.
 		C_IdGruppo_1 = Conto_Collegato(C_Conto)
 		If IsNt(C_Conto) = False Then

@@ -72,7 +72,7 @@ Partial Friend Class S_Partita_doppia_dd
         End If
         Me.Cursor = Cursors.Default
         C_progetto_2 = DcProgetto.SelectedValue
-        DcProgetto.Text = DcProgetto.SelectedItem.ToString
+        DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
         ' Only project ids above 10000001 look up their site. Other ids leave both site values as
         ' they were.
         If Not IsNothing.IsNt(C_progetto_2) And C_progetto_2 > 10000001 Then
@@ -167,7 +167,7 @@ Partial Friend Class S_Partita_doppia_dd
             Exit Sub
         End If
         Id_SedeAmm = ComboSedeAmm.SelectedValue
-        ComboSedeAmm.Text = ComboSedeAmm.SelectedItem.ToString
+        ComboSedeAmm.Text = ComboSedeAmm.GetItemText(ComboSedeAmm.SelectedItem)
         If Not IsNothing.IsNt(Id_SedeAmm) Then
             Data.Focus()
         End If
@@ -651,7 +651,7 @@ uscita_data_report:
             Exit Sub
         End If
         C_Valuta = DataCombo4.SelectedValue
-        DataCombo4.Text = DataCombo4.SelectedItem.ToString
+        DataCombo4.Text = DataCombo4.GetItemText(DataCombo4.SelectedItem)
         If Not IsNothing.IsNt(C_Valuta) Then
 
             ' Empty amounts become 0, and both amount boxes are enabled only once a currency is

@@ -267,7 +267,7 @@ Partial Friend Class S_Partitadoppia_A
         ' A commit with no selected value leaves the current contact unchanged.
         If DataCombo2.SelectedValue Is Nothing Then Exit Sub
         C_Contatto = DataCombo2.SelectedValue
-        DataCombo2.Text = DataCombo2.SelectedItem.ToString
+        DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
         ' Moving focus to Description runs Description_Enter again, so the badge and contact
         ' checks are repeated after a contact is chosen.
         Description.Enabled = True : Description.Focus()

@@ -212,7 +212,7 @@ Partial Friend Class S_Partitadoppia_A
         'l'istruzione che riporta il valore della selezione fatta dall'utente alla variabile
         C_SedeCompetenza = ComboSede.SelectedValue
         ' e questa invece lo visualizza in ComboSede
-        ComboSede.Text = ComboSede.SelectedItem.ToString()
+        ComboSede.Text = ComboSede.GetItemText(ComboSede.SelectedItem)
         ' The administrative office defaults to the competence office only while it is empty. A
         ' choice already made is kept.
         If IsNothing.IsNt(Id_SedeAmm) And Not IsNothing.IsNt(C_SedeCompetenza) Then
@@ -311,7 +311,7 @@ Partial Friend Class S_Partitadoppia_A
             Exit Sub
         End If
         C_Conto = DCBItem.SelectedValue
-        DCBItem.Text = DCBItem.SelectedItem.ToString()
+        DCBItem.Text = DCBItem.GetItemText(DCBItem.SelectedItem)
         C_IdGruppo_1 = Conto_Collegato(C_Conto)
         If Not IsNothing.IsNt(C_Conto) Then
             Variabile_passaggio = C_Conto

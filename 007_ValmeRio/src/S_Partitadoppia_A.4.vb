@@ -56,7 +56,7 @@ Partial Class S_Partitadoppia_A
         Me.Cursor = System.Windows.Forms.Cursors.Default
 
         C_progetto_2 = DcProgetto.SelectedValue
-        DcProgetto.Text = DcProgetto.SelectedItem.ToString
+        DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
 
         ' Only project ids above 10000001 load the site; lower or empty ids leave the site combos
         ' as they are.
@@ -141,7 +141,7 @@ no3:
     Private Sub ComboSedeAmm_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles ComboSedeAmm.SelectionChangeCommitted
         If ComboSedeAmm.SelectedValue Is Nothing Then Exit Sub
         Id_SedeAmm = ComboSedeAmm.SelectedValue
-        ComboSedeAmm.Text = ComboSedeAmm.SelectedItem.ToString
+        ComboSedeAmm.Text = ComboSedeAmm.GetItemText(ComboSedeAmm.SelectedItem)
         If IsNt(Id_SedeAmm) = True Then
             Exit Sub
         End If
@@ -470,7 +470,7 @@ esci_salvataggio:
     Private Sub DataCombo4_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles DataCombo4.SelectionChangeCommitted
         If DataCombo4.SelectedValue Is Nothing Then Exit Sub
         C_Valuta = DataCombo4.SelectedValue
-        DataCombo4.Text = DataCombo4.SelectedItem.ToString
+        DataCombo4.Text = DataCombo4.GetItemText(DataCombo4.SelectedItem)
         If IsNt(C_Valuta) = False Then
 
             ' Empty amounts become 0 so both fields hold a number once a currency is chosen.

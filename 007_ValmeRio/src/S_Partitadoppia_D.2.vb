@@ -357,7 +357,7 @@ Partial Friend Class S_Partitadoppia_D
 
         C_SedeCompetenza = ComboSede.SelectedValue
 
-        ComboSede.Text = ComboSede.SelectedItem.ToString
+        ComboSede.Text = ComboSede.GetItemText(ComboSede.SelectedItem)
 
         ' The administrative office defaults to the office of competence only while it is unset;
         ' an earlier choice is kept.

@@ -62,7 +62,7 @@ Partial Friend Class S_Partitadoppia_D
         ' SelectedValue must convert to Double; the Nothing check above covers an empty selection.
         C_Contatto = CType(DataCombo2.SelectedValue, Double)
 
-        DataCombo2.Text = DataCombo2.SelectedItem.ToString
+        DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
 
         ' The text ends as the plain company name, without the badge shown in the list.
         DataCombo2.Text = CaricaValore("contatti", "nomesocietà", "idcontatto", C_Contatto)
@@ -322,7 +322,7 @@ Partial Friend Class S_Partitadoppia_D
         End If
 
         C_Conto = CType(DCBItem.SelectedValue, Double)
-        DCBItem.Text = DCBItem.SelectedItem.ToString
+        DCBItem.Text = DCBItem.GetItemText(DCBItem.SelectedItem)
         ' The group must be set before the IdContoLeggi check, which receives it through
         ' Variabile_passaggio1.
         C_IdGruppo_1 = Conto_Collegato(C_Conto)

@@ -58,7 +58,7 @@ Partial Friend Class S_Partitadoppia_D
         Me.Cursor = System.Windows.Forms.Cursors.Default
 
         C_progetto_2 = DcProgetto.SelectedValue
-        DcProgetto.Text = DcProgetto.SelectedItem.ToString
+        DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
 
         ' Site lookup runs only for project ids greater than 10000001; otherwise the combos show
         ' the sites already held.
@@ -175,7 +175,7 @@ Partial Friend Class S_Partitadoppia_D
         If ComboSedeAmm.SelectedValue Is Nothing Then Exit Sub
 
         Id_SedeAmm = ComboSedeAmm.SelectedValue
-        ComboSedeAmm.Text = ComboSedeAmm.SelectedItem.ToString
+        ComboSedeAmm.Text = ComboSedeAmm.GetItemText(ComboSedeAmm.SelectedItem)
         If Not IsNothing.IsNt(Id_SedeAmm) Then
             Data.Focus()
         End If
@@ -561,7 +561,7 @@ Partial Friend Class S_Partitadoppia_D
         If DataCombo4.SelectedValue Is Nothing Then Exit Sub
 
         C_Valuta = DataCombo4.SelectedValue
-        DataCombo4.Text = DataCombo4.SelectedItem.ToString
+        DataCombo4.Text = DataCombo4.GetItemText(DataCombo4.SelectedItem)
 
         If Not IsNothing.IsNt(C_Valuta) Then
             ' Amounts become 0 when IsNt is true for them, so both fields hold a value once
