@@ -109,4 +109,31 @@ Public Class MaschereScritteTests
         Assert.Equal(150D, CDec(righe.Rows(1)("eurodepositi")))
         Assert.Equal(righe.Rows(0)("numerotransazione"), righe.Rows(1)("numerotransazione"))
     End Sub
+
+    <Fact>
+    Public Sub UnProgettoSenzaLineaFinanziariaNonSiSalva()
+        Azienda.Sql(Ditta.Db, "INSERT INTO AreeBilanci (IdAreaBil, Descrizione) VALUES (3, @p0)", "Sedi")
+        Azienda.Campo("VariabiliComuni", "Id_Progetto") = 0
+        Azienda.ModaliChiuse(Sub() Azienda.Chiama("TreatForms", "LoadForm", "project", True))
+        Dim p = Azienda.Maschera("Project")
+        Scegli(p, "DcAreaBil", 3)
+        Ctl(Of TextBox)(p, "Number").Text = "P-02"
+        Ctl(Of TextBox)(p, "Description").Text = "SenzaDonor"
+        Dim messaggi = Azienda.ModaliChiuse(Sub() Ctl(Of Button)(p, "Command1").PerformClick())
+        Assert.Equal({CStr(Azienda.Chiama("ModuleTraduzioni", "S_NonCompleto"))}, messaggi)
+        Assert.Equal(0, Azienda.Sql(Ditta.Db, "SELECT id FROM progetti WHERE number = @p0", "P-02").Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub IPercipientiSiApronoConLeLoroTabelleDiLavoroENonRegistranoSenzaImporto()
+        Azienda.ModaliChiuse(Sub() Azienda.Chiama("TreatForms", "LoadForm", "PercipientiInserimento", True))
+        Assert.True(Azienda.Visibile("PercipientiInserimento_14"))
+        Dim pc = CStr(Azienda.Campo("ApriDbSede", "NomePc"))
+        Assert.Equal(0, Azienda.Sql(Ditta.Db, "SELECT * FROM [Percipientidettaglio" & pc & "]").Rows.Count)
+        Dim f = Azienda.Maschera("PercipientiInserimento_14")
+        Dim prima = Azienda.Sql(Ditta.Db, "SELECT * FROM partitadoppia").Rows.Count
+        Dim messaggi = Azienda.ModaliChiuse(Sub() Ctl(Of Button)(f, "Command2").PerformClick())
+        Assert.Equal({CStr(Azienda.Chiama("ModuleTraduzioni", "S_NoRcd"))}, messaggi)
+        Assert.Equal(prima, Azienda.Sql(Ditta.Db, "SELECT * FROM partitadoppia").Rows.Count)
+    End Sub
 End Class
