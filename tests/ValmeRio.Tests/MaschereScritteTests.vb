@@ -20,6 +20,8 @@ Public Class MaschereScritteTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Azienda.ChiudiForm()
+        ' A refused save leaves the program's error flag set, which the splash reads at the next start.
+        Azienda.Campo("ApriDbSede", "Errore") = False
     End Sub
 
     Private Shared Function Ctl(Of T As Control)(f As Form, nome As String) As T
