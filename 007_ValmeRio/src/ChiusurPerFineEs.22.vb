@@ -128,7 +128,7 @@ WrongData:
     End Sub
 
     Private Sub Button8GV_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button8GV.Click
-        If IsNothing(DataGridGV) Then Exit Sub
+        If Information.IsNothing(DataGridGV) Then Exit Sub
         GetExcel(NomeFolderTemp & "\ExpForm.xlsx")
         MyXl.Application.Visible = True
         FocusSheet("ExpForm")

@@ -59,7 +59,7 @@ Partial Friend Class ChiusuraDebitoriCAuto
             sql = sql & vbCrLf & " ( partitadoppia.idsedecompetenza =" & C_FiltraComp
             sql = sql & vbCrLf & " ) "
         End If
-        If Check1.CheckState = vbChecked Then
+        If Check1.CheckState = CheckState.Checked Then
             sql = sql & vbCrLf & " and not partitadoppia.IdProgettorendiconto = 10000001"
         End If
 

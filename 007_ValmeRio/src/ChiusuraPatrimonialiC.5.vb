@@ -209,7 +209,7 @@ Partial Class ChiusuraPatrimonialiC
 
         ' The query only opens the table for adding rows.
         sql = "select * from partitadoppia where idtransazione =0"
-        rrcd4.Open(sql, cn, adOpenKeyset, adLockPessimistic)
+        rrcd4.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         With rrcd4
             .AddNew()
@@ -388,7 +388,7 @@ Partial Class ChiusuraPatrimonialiC
             sql = "select * from partitadoppiaCollegate"
             sql = sql & vbCrLf & " where numerotransazione = " & N_TransL1
             sql = sql & vbCrLf & " and  idsede = " & Id_SedeGlobale
-            .Open(sql, cn, adOpenKeyset, adLockPessimistic)
+            .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
             If (.EOF = True) Then
                 .AddNew()

@@ -95,7 +95,7 @@ Partial Friend Class I_GiroConto
         sql = "select * from partitadoppiaCollegate"
         rs.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         rs.AddNew()
-        rs.Fields("Form").Value = Left(Me.Name, 100)
+        rs.Fields("Form").Value = Strings.Left(Me.Name, 100)
 
         ' Every number starts at 0, so an empty text box leaves 0 in the link row;
         ' numerotransazione2 and numerotransazione3 always stay 0 here.

@@ -129,13 +129,13 @@ Partial Friend Class TransferhqLocoIncassoDonor
 
         'figura caso per caso 
         On Error Resume Next
-        TblInput = CaricaValoriControlli.StringaCaricaValute(C_SedeCompetenza)
+        TblInput = ValutaIdeale.StringaCaricaValute(C_SedeCompetenza)
 
         ' Project 10000001 uses the global office's currency list instead of the competence
         ' office's.
         If IsNothing.IsNt(C_ProgettoRendiconto) = False And C_ProgettoRendiconto = 10000001 Then
 
-            TblInput = CaricaValoriControlli.StringaCaricaValute(Id_SedeGlobale)
+            TblInput = ValutaIdeale.StringaCaricaValute(Id_SedeGlobale)
         End If
 
         CaricaCB(DataCombo3, TblInput, "descrizione", "id")
@@ -544,13 +544,13 @@ Partial Friend Class TransferhqLocoIncassoDonor
             ComboSede.Text = CaricaValore("elencosedi", "città", "idsede", C_SedeCompetenza)
         End If
 
-        CaricaCB(DataCombo3, CaricaValoriControlli.StringaCaricaValute(C_SedeCompetenza), "descrizione", "id")
+        CaricaCB(DataCombo3, ValutaIdeale.StringaCaricaValute(C_SedeCompetenza), "descrizione", "id")
 
 
         ' Project 10000001 reloads the currency list from the global office, replacing the list
         ' loaded just above.
         If C_ProgettoRendiconto = 10000001 Then
-            CaricaCB(DataCombo3, CaricaValoriControlli.StringaCaricaValute(Id_SedeGlobale), "descrizione", "id")
+            CaricaCB(DataCombo3, ValutaIdeale.StringaCaricaValute(Id_SedeGlobale), "descrizione", "id")
         End If
 
         On Error Resume Next

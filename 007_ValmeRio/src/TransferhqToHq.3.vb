@@ -25,6 +25,7 @@ Partial Friend Class TransferhqToHq
     Dim C_SedeC As Double
     Dim C_SedeAmm As Double
     Dim C_Valuta_2_C As Double
+    Dim C_Transferred, C_received, C_bank, ValoreBanca As Decimal
 
     Private Sub Bankcharges_Enter(eventSender As Object, eventArgs As EventArgs) Handles Bankcharges.Enter
         ' The whole text is selected so typing replaces the old amount.

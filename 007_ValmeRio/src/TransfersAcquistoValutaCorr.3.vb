@@ -153,7 +153,7 @@ Partial Friend Class TransfersAcquistoValutaCorr
                 .AddNew()
                 .Fields("idsede").Value = Sede_Passaggio
                 ' Left keeps the form name within 100 characters.
-                .Fields("Form").Value = Left(Me.Name, 100)
+                .Fields("Form").Value = Strings.Left(Me.Name, 100)
             End If
             ' All four numbers are cleared first, so a reused row keeps no stale link; only the
             ' first two are filled again, and NumeroTransazione2 and NumeroTransazione3 stay 0.

@@ -20,7 +20,7 @@ Partial Class TransfersHQCambiaValutaIECorr
         received.Text = Grossbirr.Text + 0 - (Bankcharges.Text + 0)
         C_received = received.Text / ExchangeRate_C.Text
         C_received = Math.Round(C_received, 2)
-        C_Transferred = Math.Round(CambiatiInforEuro.Text, 2)
+        C_Transferred = Math.Round(CDec(CambiatiInforEuro.Text), 2)
         ' The charge in reporting currency is the transferred amount minus the received amount.
         ' For example, gross 1000, charges 25 and rate 50 give received 975 and C_received 19.50;
         ' with 20.00 transferred, C_bank is 0.50.

@@ -53,7 +53,7 @@ onlysedeamm:
         ' Errors raised before the Resume Next further down only show S_WarnAccTransfers. The site
         ' fields and focus are then left as they were.
         On Error GoTo errore
-        If Not IsNothing(C_ProgettoRendiconto) Then
+        If Not IsNt(C_ProgettoRendiconto) Then
 
             DiffCambioCambiati.ReadOnly = False
             DiffCambioCambiati.BackColor = System.Drawing.ColorTranslator.FromOle(&HFFFFFF)
@@ -63,12 +63,12 @@ onlysedeamm:
             ' 10000001 uses Sede_Passaggio instead. Lower ids leave C_SedeC unchanged.
             If C_ProgettoRendiconto > 10000001 Then
                 C_SedeC = Sede_progetto(C_ProgettoRendiconto)
-            ElseIf C_ProgettoRendiconto = 10000001 And IsNothing(C_SedeC) Then
+            ElseIf C_ProgettoRendiconto = 10000001 And IsNt(C_SedeC) Then
                 C_SedeC = Sede_Passaggio
             End If
 
             ' The administrative site defaults to the competence site.
-            If IsNothing(C_SedeAmm) Then C_SedeAmm = C_SedeC
+            If IsNt(C_SedeAmm) Then C_SedeAmm = C_SedeC
             ComboSede.Text = CaricaValore("elencosedi", "città", "idsede", C_SedeC)
             ComboSedeAmm.Text = CaricaValore("elencosedi", "città", "idsede", C_SedeAmm)
             C_ContoTransfers = F_ContoTransfers()
@@ -125,17 +125,17 @@ errore:
         ' the description instead.
         If KeyAscii = 13 Or KeyAscii = 9 Then
             e.Handled = True
-            If Not IsNothing(C_contobanca) Then Descrizione.Focus()
+            If Not IsNt(C_contobanca) Then Descrizione.Focus()
 
         End If
     End Sub
     Private Sub ComboSede_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ComboSede.Enter
         ' Only projects above 10000001 reload the site from the project. This matches the rule
         ' applied when the project field is left.
-        If Not IsNothing(C_ProgettoRendiconto) And C_ProgettoRendiconto > 10000001 Then
+        If Not IsNt(C_ProgettoRendiconto) And C_ProgettoRendiconto > 10000001 Then
             C_SedeC = Sede_progetto(C_ProgettoRendiconto)
-            If IsNothing(C_SedeAmm) And Not IsNothing(C_SedeC) Then C_SedeAmm = C_SedeC
-            If Not IsNothing(C_SedeAmm) Then
+            If IsNt(C_SedeAmm) And Not IsNt(C_SedeC) Then C_SedeAmm = C_SedeC
+            If Not IsNt(C_SedeAmm) Then
                 ComboSedeAmm.Text = CaricaValore("elencosedi", "città", "idsede", C_SedeAmm)
                 If UsaSedeAmm = True Then
                     ComboSedeAmm.Focus()
@@ -147,7 +147,7 @@ errore:
         Else
             ' In a single-line If, the statement after the colon belongs to the Then part. So the
             ' administrative site is defaulted only when the competence site was defaulted too.
-            If IsNothing(C_SedeC) Then C_SedeC = Sede_Passaggio : If IsNothing(C_SedeAmm) Then C_SedeAmm = C_SedeC
+            If IsNt(C_SedeC) Then C_SedeC = Sede_Passaggio : If IsNt(C_SedeAmm) Then C_SedeAmm = C_SedeC
             ComboSede.Text = CaricaValore("elencosedi", "città", "idsede", C_SedeC)
             ComboSedeAmm.Text = CaricaValore("elencosedi", "città", "idsede", C_SedeAmm)
         End If
@@ -160,8 +160,8 @@ errore:
         ComboSede.Text = ComboSede.SelectedItem.ToString
 
         ' A chosen competence site never overwrites an administrative site already set.
-        If IsNothing(C_SedeAmm) And Not IsNothing(C_SedeC) Then C_SedeAmm = C_SedeC
-        If Not IsNothing(C_SedeC) Then
+        If IsNt(C_SedeAmm) And Not IsNt(C_SedeC) Then C_SedeAmm = C_SedeC
+        If Not IsNt(C_SedeC) Then
             ComboSedeAmm.Text = CaricaValore("elencosedi", "città", "idsede", C_SedeAmm)
             ' UsaSedeAmm decides whether the administrative site is asked for or skipped.
             If UsaSedeAmm = True Then
@@ -179,8 +179,8 @@ errore:
         Dim KeyAscii As Short = Asc(e.KeyChar)
         If KeyAscii = 13 Or KeyAscii = 9 Then
             e.Handled = True
-            If IsNothing(C_SedeAmm) And Not IsNothing(C_SedeC) Then C_SedeAmm = C_SedeC
-            If Not IsNothing(C_SedeC) Then
+            If IsNt(C_SedeAmm) And Not IsNt(C_SedeC) Then C_SedeAmm = C_SedeC
+            If Not IsNt(C_SedeC) Then
                 ComboSedeAmm.Text = CaricaValore("elencosedi", "città", "idsede", C_SedeAmm)
                 If UsaSedeAmm = True Then
                     ComboSedeAmm.Focus()
@@ -223,7 +223,7 @@ errore:
         Dim KeyAscii As Short = Asc(e.KeyChar)
         If KeyAscii = 13 Or KeyAscii = 9 Then
             e.Handled = True
-            If IsNothing(C_SedeAmm) Then ComboSedeAmm.Text = CaricaValore("elencosedi", "città", "idsede", C_SedeAmm)
+            If IsNt(C_SedeAmm) Then ComboSedeAmm.Text = CaricaValore("elencosedi", "città", "idsede", C_SedeAmm)
             Visualizza()
             DataCombo1.Focus()
         End If
@@ -254,7 +254,7 @@ errore:
             e.Handled = True
             ' The second administrative site defaults to C_SedeCompetenza_C. This happens only on
             ' Enter or Tab, and only if it is still unset.
-            If IsNothing(C_SedeAmm1) And Not IsNothing(C_SedeCompetenza_C) Then
+            If IsNt(C_SedeAmm1) And Not IsNt(C_SedeCompetenza_C) Then
                 C_SedeAmm1 = C_SedeCompetenza_C
                 ComboSedeAmm1.Text = CaricaValore("elencosedi", "città", "idsede", C_SedeAmm1)
             End If

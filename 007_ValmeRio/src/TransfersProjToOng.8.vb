@@ -134,7 +134,7 @@ Partial Public Class TransfersProjToOng
         ComboSedeAmm.Text = CaricaValoriControlli.CaricaValore("elencosedi", "città", "idsede", C_SedeAmm)
         ComboSede.Text = CaricaValoriControlli.CaricaValore("elencosedi", "città", "idsede", C_SedeC)
         C_Contatto = 0
-        Call CaricaValoriControlli.CaricaCB(DataCombo2, CaricaValoriControlli.StringaCaricaValute(1), "descrizione", "id")
+        Call CaricaValoriControlli.CaricaCB(DataCombo2, ValutaIdeale.StringaCaricaValute(1), "descrizione", "id")
         On Error Resume Next
         ' Replication prefill runs only when IsLd reports the form loaded, Id_Valuta is set and
         ' Replicate is true. It takes project, currency and office from the globals instead of the

@@ -26,7 +26,7 @@ Partial Friend Class TransfersProjToOngCor
         C_received = received.Text / ExchangeRate_C.Text
         C_received = Math.Round(C_received, 2)
 
-        C_Transferred = Math.Round(CambiatiInforEuro.Text, 2)
+        C_Transferred = Math.Round(CDec(CambiatiInforEuro.Text), 2)
 
 
         ' The charge in report currency is what is left over after rounding. Example: transferred

@@ -294,7 +294,7 @@ Partial Friend Class TransfersProjToOngCor
 
                 C_Contatto = 0
 
-                CaricaValoriControlli.CaricaCB(DataCombo2, CaricaValoriControlli.StringaCaricaValute(1), "descrizione", "id")
+                CaricaValoriControlli.CaricaCB(DataCombo2, ValutaIdeale.StringaCaricaValute(1), "descrizione", "id")
                 On Error Resume Next
                 VisualizzaMovimento()
 

@@ -74,6 +74,7 @@ Partial Friend Class TransfersProjToOngCor
 	Dim C_ContoSpese_C As Double
 	Dim CC_Cassaloco_C As Double
 	Dim CC_Bancaloco_C As Double
+	Dim C_ContoCassaloco_C As Double
 	Dim xRate_C As Decimal
 	Dim C_ValutaSC As Double
 	Dim C_Contatto As Double

@@ -1,0 +1,70 @@
+Partial Class ChiusuraProgettiiBilancio
+    Inherits System.Windows.Forms.Form
+
+    <System.Diagnostics.DebuggerNonUserCode()>
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
+    <System.Diagnostics.DebuggerNonUserCode()>
+    Protected Overrides Sub Dispose(ByVal Disposing As Boolean)
+        If Disposing AndAlso components IsNot Nothing Then components.Dispose()
+        MyBase.Dispose(Disposing)
+    End Sub
+
+    Private components As System.ComponentModel.IContainer
+
+    ' InitializeComponent: the controls its code uses, laid out in rows.
+    Public WithEvents Command2 As System.Windows.Forms.Button
+    Public WithEvents Command8 As System.Windows.Forms.Button
+
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container()
+        Me.DataInizio = New System.Windows.Forms.TextBox()
+        Me.DataChiusura = New System.Windows.Forms.TextBox()
+        Me.Command1 = New System.Windows.Forms.Button()
+        Me.ComboLingua = New System.Windows.Forms.ComboBox()
+        Me.Command3 = New System.Windows.Forms.Button()
+        Me.Command4 = New System.Windows.Forms.Button()
+        Me.Balance = New System.Windows.Forms.TextBox()
+        Me.Label2 = New System.Windows.Forms.Label()
+        Me.Label1 = New System.Windows.Forms.Label()
+        Me.Label21 = New System.Windows.Forms.Label()
+        Me.Button24 = New System.Windows.Forms.Button()
+        Me.Command2 = New System.Windows.Forms.Button()
+        Me.Command8 = New System.Windows.Forms.Button()
+        Me.SuspendLayout()
+        Me.DataInizio.SetBounds(10, 10, 120, 20)
+        Me.Controls.Add(Me.DataInizio)
+        Me.DataChiusura.SetBounds(138, 10, 120, 20)
+        Me.Controls.Add(Me.DataChiusura)
+        Me.Command1.SetBounds(266, 10, 120, 30)
+        Me.Controls.Add(Me.Command1)
+        Me.ComboLingua.SetBounds(394, 10, 200, 21)
+        Me.Controls.Add(Me.ComboLingua)
+        Me.Command3.SetBounds(602, 10, 120, 30)
+        Me.Controls.Add(Me.Command3)
+        Me.Command4.SetBounds(730, 10, 120, 30)
+        Me.Controls.Add(Me.Command4)
+        Me.Balance.SetBounds(858, 10, 120, 20)
+        Me.Controls.Add(Me.Balance)
+        Me.Label2.SetBounds(10, 46, 150, 20)
+        Me.Controls.Add(Me.Label2)
+        Me.Label1.SetBounds(168, 46, 150, 20)
+        Me.Controls.Add(Me.Label1)
+        Me.Label21.SetBounds(326, 46, 150, 20)
+        Me.Controls.Add(Me.Label21)
+        Me.Button24.SetBounds(484, 46, 120, 30)
+        Me.Controls.Add(Me.Button24)
+        Me.Command2.SetBounds(612, 46, 120, 30)
+        Me.Command2.Text = "Command2"
+        Me.Controls.Add(Me.Command2)
+        Me.Command8.SetBounds(740, 46, 120, 30)
+        Me.Command8.Text = "Command8"
+        Me.Controls.Add(Me.Command8)
+        Me.ClientSize = New System.Drawing.Size(993, 215)
+        Me.Name = "ChiusuraProgettiiBilancio"
+        Me.Text = "ChiusuraProgettiiBilancio"
+        Me.ResumeLayout(False)
+    End Sub
+End Class
