@@ -563,6 +563,7 @@ Partial Module CreaTabelle_14
         Ssql = Ssql & vbCrLf & "[TitoloBreve] [nvarchar](30) NULL,"
         Ssql = Ssql & vbCrLf & "[IdDateStart] [datetime] NULL,"
         Ssql = Ssql & vbCrLf & "[IdDateProroga] [datetime] NULL,"
+        Ssql = Ssql & vbCrLf & "[IdDataChiusuraBil] [datetime] NULL,"
         Ssql = Ssql & vbCrLf & "[IdDateEnd] [datetime] NULL,"
         ' smallint columns accept -32,768 to 32,767 only.
         Ssql = Ssql & vbCrLf & "[Report] [smallint] NULL,"

@@ -1,0 +1,152 @@
+Imports System.Windows.Forms
+Imports Xunit
+
+''' <summary>
+''' The closing and transfer forms of ValmeRio on a company made on the stand-in: head office Roma
+''' and branch Nairobi, the NGO project 10000001 (books closed on 31/12/2023) and a project of the
+''' branch, a bank account and the transfers account that the Sitgen table names. Each test opens
+''' its form as the menu or hub does (TreatForms.LoadForm) and runs its main button.
+''' </summary>
+Public Class TrasferimentiChiusureTests
+    Implements IClassFixture(Of Azienda), IDisposable
+
+    Private ReadOnly Ditta As Azienda
+    Private Shared Preparata As String
+
+    Public Sub New(ditta As Azienda)
+        Me.Ditta = ditta
+        If Preparata <> ditta.Db Then
+            Dim db = ditta.Db
+            Azienda.Sql(db, "insert into elencosedi (Città) values (@p0)", "Roma")
+            Azienda.Sql(db, "insert into elencosedi (Città) values (@p0)", "Nairobi")
+            Azienda.Sql(db, "insert into valute (Id, Descrizione) values (1001, @p0)", "Euro")
+            Azienda.Sql(db, "insert into progetti (ID, TitoloBreve, IdSede, Chiuso, IdValutaReport, IdDataBilancio) values (10000001, @p0, 1, 0, 1001, @p1)", "ONG", New Date(2023, 12, 31))
+            Azienda.Sql(db, "insert into progetti (ID, TitoloBreve, IdSede, Chiuso, IdValutaReport) values (10000002, @p0, 2, 0, 1001)", "Pozzi Kenya")
+            Azienda.Sql(db, "insert into gruppicoge (IDGruppo, IdGruppi, Gruppi, category) values (31, 'C.IV.1', @p0, 'A')", "Banche")
+            Azienda.Sql(db, "insert into gruppicoge (IDGruppo, IdGruppi, Gruppi, category) values (52, 'D.07', @p0, 'P')", "Trasferimenti")
+            Azienda.Sql(db, "insert into conti (IdConto, NomeConto, ContoReport, IdChiave, IdProgetto, IdGruppoCoge, idgruppi, IdMastro, IDTipoConto) values (100, @p0, 'C.IV.1.1', 'C.IV.1.1', 10000001, 31, 'C.IV.1', 3, 1)", "Banca Roma")
+            ' The Sitgen accounts of the transfers: funds sent (1), transfers (2), loans to projects (7),
+            ' transfers from the field (28), funds sent between branches (32).
+            For Each conto In {New Object() {210, "Fondi inviati", 1}, New Object() {200, "Trasferimenti", 2}, New Object() {220, "Prestiti a progetti", 7},
+                               New Object() {230, "Trasferimenti da campo", 28}, New Object() {240, "Invii tra sedi", 32}}
+                Azienda.Sql(db, "insert into conti (IdConto, NomeConto, ContoReport, IdChiave, IdProgetto, IdGruppoCoge, idgruppi, IdMastro, IDTipoConto) values (@p0, @p1, @p2, @p2, 10000001, 52, 'D.07', 2, 1)", conto(0), conto(1), "D.07." & CStr(conto(2)))
+                Azienda.Sql(db, "insert into TabellaContiUtiliTransfersHq (id, IDConto, Description) values (@p0, @p1, @p2)", conto(2), conto(0), conto(1))
+            Next
+            ' The views the login makes (About runs CreaTutte).
+            ApriAzienda()
+            Azienda.ModaliChiuse(Sub() Azienda.Chiama("CreaViewes_14", "CreaTutte"))
+            Preparata = db
+        End If
+        ApriAzienda()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Azienda.ChiudiForm()
+    End Sub
+
+    ''' <summary>The company open for this computer, as Apri_Sede opens it, and the user's rights and
+    ''' closing dates as the login and the menu Avvio_contabilita set them.</summary>
+    Private Sub ApriAzienda()
+        Azienda.Campo("ApriDbSede", "NomeUserNpw") = ""
+        Azienda.Campo("ApriDbSede", "NomePc") = Environment.MachineName.Split("."c)(0)
+        Azienda.ModaliChiuse(Sub() Azienda.Chiama("ApriDbSede", "Apri_Sede", Ditta.Id))
+        For Each diritto In {"AB_Inserisci", "AB_Cancella", "AB_Bilancio", "AB_DataBilancio", "Amministratore"}
+            Azienda.Campo("AbilitazioneUtente", diritto) = True
+        Next
+        Azienda.Campo("Funzioni_datadefinitiva", "Id_DataBilancio") = Azienda.Chiama("Funzioni_datadefinitiva", "F_DataBilancio")
+        Azienda.Campo("Funzioni_datadefinitiva", "Id_DataChiusuraEsercizio") = Azienda.Chiama("Funzioni_datadefinitiva", "F_DataChiusuraEsercizio")
+    End Sub
+
+    Private Shared Function Controllo(f As Form, nome As String) As Control
+        Return f.Controls.Find(nome, True)(0)
+    End Function
+
+    ''' <summary>Picks the list entry whose value is given, as a user's choice in the combo does.</summary>
+    Private Shared Sub Scegli(f As Form, combo As String, valore As Object)
+        Dim c = CType(Controllo(f, combo), ComboBox)
+        c.SelectedValue = valore
+        Azienda.Evento(c, "OnSelectionChangeCommitted", EventArgs.Empty)
+    End Sub
+
+    Private Shared Function Clic(f As Form, bottone As String) As List(Of String)
+        Return Azienda.ModaliChiuse(Sub() CType(Controllo(f, bottone), Button).PerformClick())
+    End Function
+
+    ''' <summary>Opens a form as its hub does and returns it.</summary>
+    Private Shared Function Apri(nome As String) As Form
+        Azienda.ModaliChiuse(Sub() Azienda.Chiama("TreatForms", "LoadForm", nome, True))
+        Return Azienda.Maschera(nome)
+    End Function
+
+    ''' <summary>The lines of a transaction as "account:euro in-euro out", by account.</summary>
+    Private Function Ultima() As Integer
+        Return CInt(Azienda.Sql(Ditta.Db, "select max(numerotransazione) from partitadoppia").Rows(0)(0))
+    End Function
+
+    Private Function Movimenti(numero As Object) As String
+        Dim t = Azienda.Sql(Ditta.Db, "select idconto, eurodepositi, europrelievi from partitadoppia where numerotransazione = @p0 order by idconto, eurodepositi", numero)
+        Return String.Join(" ", t.Rows.Cast(Of DataRow).Select(Function(r) CInt(r(0)) & ":" & CDec(r(1)).ToString("0") & "-" & CDec(r(2)).ToString("0")))
+    End Function
+
+    ''' <summary>Fills a transfer form (TransfersInviaPR unless named) as a user sending funds from Roma's bank to the Nairobi
+    ''' project does; the dates are given.</summary>
+    Private Shared Function InvioFondi(data As String, Optional maschera As String = "TransfersInviaPR") As Form
+        Dim f = Apri(maschera)
+        Controllo(f, "IdDataBilancio").Text = data
+        Controllo(f, "Iddate").Text = data
+        Scegli(f, "DcProgetto", 10000002)
+        Scegli(f, "ComboSedeAmm", 2)
+        Scegli(f, "DataCombo3", 1001)
+        Scegli(f, "DCBanca1", 100)
+        Controllo(f, "Description").Text = "Fondi per Nairobi"
+        Controllo(f, "NetTransferred").Text = "1000"
+        Controllo(f, "grossbirr").Text = "1000"
+        Controllo(f, "received").Text = "1000"
+        Controllo(f, "ExchangeRate").Text = "1"
+        Controllo(f, "Bankcharges").Text = ""
+        Return f
+    End Function
+
+    <Fact>
+    Public Sub InvioFondiAllaSedeRegistraBancaEConto()
+        Dim f = InvioFondi("15/03/2024")
+        Dim messaggi = Clic(f, "Command1")
+        Dim numero = Ultima()
+        Assert.Contains(CStr(Azienda.Chiama("ModuleTraduzioni", "S_InfoRcdNr")) & numero, messaggi)
+        ' Head office: bank to loans to projects; project: funds sent to transfers, all in euro.
+        Assert.Equal("100:0-1000 200:1000-0 210:0-1000 220:1000-0", Movimenti(numero))
+        Dim t = Azienda.Sql(Ditta.Db, "select idprogetto, IDContoBanca, NetTransferred, idsede from Transfershq where numerotransazione = @p0", numero)
+        Assert.Equal(1, t.Rows.Count)
+        Assert.Equal(10000002, CInt(t.Rows(0)("idprogetto")))
+        Assert.Equal(2, CInt(t.Rows(0)("idsede")))
+    End Sub
+
+    <Fact>
+    Public Sub UnaDataNelPeriodoChiusoNonRegistraIlTrasferimento()
+        Dim prima = Azienda.Sql(Ditta.Db, "select count(*) from partitadoppia").Rows(0)(0)
+        Dim f = InvioFondi("15/06/2023")
+        Dim messaggi = Clic(f, "Command1")
+        Assert.Equal(prima, Azienda.Sql(Ditta.Db, "select count(*) from partitadoppia").Rows(0)(0))
+        Assert.Contains(CStr(Azienda.Chiama("ModuleTraduzioni", "S_WrongDate")), messaggi)
+    End Sub
+
+    <Fact>
+    Public Sub RientroFondiInSedeRegistraIlTrasferimento()
+        Dim f = InvioFondi("16/03/2024", "TransferhqToHq")
+        Dim messaggi = Clic(f, "Command1")
+        Dim numero = Ultima()
+        Assert.Contains(CStr(Azienda.Chiama("ModuleTraduzioni", "S_InfoRcdNr")) & numero, messaggi)
+        ' The branch's bank to the transfers from the field (Sitgen 28); funds sent to transfers.
+        Assert.Equal("100:0-1000 200:1000-0 210:0-1000 230:1000-0", Movimenti(numero))
+    End Sub
+
+    <Fact>
+    Public Sub PrestitoTraSediRegistraIlTrasferimento()
+        Dim f = InvioFondi("17/03/2024", "TransfersLoanHq")
+        Dim messaggi = Clic(f, "Command1")
+        Dim numero = Ultima()
+        Assert.Contains(CStr(Azienda.Chiama("ModuleTraduzioni", "S_InfoRcdNr")) & numero, messaggi)
+        ' The bank to the funds sent between branches (Sitgen 32); funds sent to transfers.
+        Assert.Equal("100:0-1000 200:1000-0 210:0-1000 240:1000-0", Movimenti(numero))
+    End Sub
+End Class
