@@ -141,9 +141,6 @@ Partial Class I_GiroConto
         Me.Label27.Name = "Label27"
         Me.Label27.SetBounds(662, 560, 150, 20)
         Me.Controls.Add(Me.Label27)
-        Me.Frame7.Name = "Frame7"
-        Me.Frame7.SetBounds(4, 250, 719, 221)
-        Me.Controls.Add(Me.Frame7)
         Me.Label12.Name = "Label12"
         Me.Label12.SetBounds(544, 79, 81, 37)
         Me.Controls.Add(Me.Label12)
@@ -241,6 +238,9 @@ Partial Class I_GiroConto
         Me.DataCombo2.Name = "DataCombo2"
         Me.DataCombo2.SetBounds(56, 102, 73, 21)
         Me.Frame7.Controls.Add(Me.DataCombo2)
+        Me.Frame7.Name = "Frame7"
+        Me.Frame7.SetBounds(4, 250, 719, 221)
+        Me.Controls.Add(Me.Frame7)
         Me.ClientSize = New System.Drawing.Size(997, 676)
         Me.Name = "I_GiroConto"
         Me.Text = "I_GiroConto"

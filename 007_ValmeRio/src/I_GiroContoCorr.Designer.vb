@@ -158,9 +158,6 @@ Partial Class I_GiroContoCorr
         Me.Label27.Name = "Label27"
         Me.Label27.SetBounds(218, 613, 150, 20)
         Me.Controls.Add(Me.Label27)
-        Me.Frame7.Name = "Frame7"
-        Me.Frame7.SetBounds(4, 250, 719, 221)
-        Me.Controls.Add(Me.Frame7)
         Me.DC_Valuta.Name = "DC_Valuta"
         Me.DC_Valuta.SetBounds(376, 613, 200, 21)
         Me.Controls.Add(Me.DC_Valuta)
@@ -227,6 +224,9 @@ Partial Class I_GiroContoCorr
         Me.Label21.Name = "Label21"
         Me.Label21.SetBounds(-64, 0, 853, 30)
         Me.Controls.Add(Me.Label21)
+        Me.Frame7.Name = "Frame7"
+        Me.Frame7.SetBounds(4, 250, 719, 221)
+        Me.Controls.Add(Me.Frame7)
         Me.ClientSize = New System.Drawing.Size(917, 676)
         Me.Name = "I_GiroContoCorr"
         Me.Text = "I_GiroContoCorr"

@@ -90,10 +90,6 @@ Partial Class TransferhqIncassoDonorCor
         Me.Label18.SetBounds(8, 19, 76, 15)
         Me.Label18.Text = "Currency"
         Me.Frame4.Controls.Add(Me.Label18)
-        Me.Frame4.Name = "Frame4"
-        Me.Frame4.SetBounds(7, 136, 573, 65)
-        Me.Frame4.Text = "Frame4"
-        Me.Controls.Add(Me.Frame4)
         Me.Command4.Name = "Command4"
         Me.Command4.SetBounds(429, 337, 153, 57)
         Me.Command4.Text = "Command4"
@@ -186,10 +182,6 @@ Partial Class TransferhqIncassoDonorCor
         Me.Label13.SetBounds(8, 64, 161, 15)
         Me.Label13.Text = "To Account"
         Me.Frame5.Controls.Add(Me.Label13)
-        Me.Frame5.Name = "Frame5"
-        Me.Frame5.SetBounds(7, 200, 573, 126)
-        Me.Frame5.Text = "Frame5"
-        Me.Controls.Add(Me.Frame5)
         Me.Iddate.Name = "Iddate"
         Me.Iddate.SetBounds(72, 16, 81, 20)
         Me.Frame2.Controls.Add(Me.Iddate)
@@ -217,14 +209,22 @@ Partial Class TransferhqIncassoDonorCor
         Me.Label1.SetBounds(8, 19, 49, 15)
         Me.Label1.Text = "Date"
         Me.Frame2.Controls.Add(Me.Label1)
-        Me.Frame2.Name = "Frame2"
-        Me.Frame2.SetBounds(7, 32, 573, 106)
-        Me.Frame2.Text = "Frame2"
-        Me.Controls.Add(Me.Frame2)
         Me.ExchangeRate.Name = "ExchangeRate"
         Me.ExchangeRate.SetBounds(271, 35, 128, 20)
         Me.ExchangeRate.ReadOnly = true
         Me.Frame4.Controls.Add(Me.ExchangeRate)
+        Me.Frame4.Name = "Frame4"
+        Me.Frame4.SetBounds(7, 136, 573, 65)
+        Me.Frame4.Text = "Frame4"
+        Me.Controls.Add(Me.Frame4)
+        Me.Frame5.Name = "Frame5"
+        Me.Frame5.SetBounds(7, 200, 573, 126)
+        Me.Frame5.Text = "Frame5"
+        Me.Controls.Add(Me.Frame5)
+        Me.Frame2.Name = "Frame2"
+        Me.Frame2.SetBounds(7, 32, 573, 106)
+        Me.Frame2.Text = "Frame2"
+        Me.Controls.Add(Me.Frame2)
         Me.ClientSize = New System.Drawing.Size(797, 439)
         Me.Name = "TransferhqIncassoDonorCor"
         Me.Text = "TransferhqIncassoDonorCor"

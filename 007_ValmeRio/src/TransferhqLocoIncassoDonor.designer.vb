@@ -62,9 +62,6 @@ Partial Friend Class TransferhqLocoIncassoDonor
         Me.ExchangeRate = New System.Windows.Forms.TextBox()
         Me.grossbirr = New System.Windows.Forms.TextBox()
         Me.SuspendLayout()
-        Me.GroupBox1.Name = "GroupBox1"
-        Me.GroupBox1.SetBounds(10, 404, 200, 60)
-        Me.Controls.Add(Me.GroupBox1)
         Me.TextBox1.Name = "TextBox1"
         Me.TextBox1.SetBounds(218, 404, 120, 20)
         Me.Controls.Add(Me.TextBox1)
@@ -86,10 +83,6 @@ Partial Friend Class TransferhqLocoIncassoDonor
         Me.NetTransferred.Name = "NetTransferred"
         Me.NetTransferred.SetBounds(12, 16, 140, 20)
         Me.Frame1.Controls.Add(Me.NetTransferred)
-        Me.Frame1.Name = "Frame1"
-        Me.Frame1.SetBounds(405, 8, 165, 49)
-        Me.Frame1.Text = "Contra Value in Euro"
-        Me.Frame4.Controls.Add(Me.Frame1)
         Me.DataCombo3.Name = "DataCombo3"
         Me.DataCombo3.SetBounds(90, 16, 89, 21)
         Me.Frame4.Controls.Add(Me.DataCombo3)
@@ -101,10 +94,6 @@ Partial Friend Class TransferhqLocoIncassoDonor
         Me.Label18.SetBounds(8, 19, 76, 15)
         Me.Label18.Text = "Currency"
         Me.Frame4.Controls.Add(Me.Label18)
-        Me.Frame4.Name = "Frame4"
-        Me.Frame4.SetBounds(7, 136, 573, 65)
-        Me.Frame4.Text = "Frame4"
-        Me.Controls.Add(Me.Frame4)
         Me.Command4.Name = "Command4"
         Me.Command4.SetBounds(429, 337, 153, 57)
         Me.Command4.Text = "Command4"
@@ -182,10 +171,6 @@ Partial Friend Class TransferhqLocoIncassoDonor
         Me.Label13.SetBounds(8, 64, 161, 15)
         Me.Label13.Text = "To Account"
         Me.Frame5.Controls.Add(Me.Label13)
-        Me.Frame5.Name = "Frame5"
-        Me.Frame5.SetBounds(7, 200, 573, 126)
-        Me.Frame5.Text = "Frame5"
-        Me.Controls.Add(Me.Frame5)
         Me.Iddate.Name = "Iddate"
         Me.Iddate.SetBounds(72, 16, 81, 20)
         Me.Frame2.Controls.Add(Me.Iddate)
@@ -214,10 +199,6 @@ Partial Friend Class TransferhqLocoIncassoDonor
         Me.Label1.SetBounds(8, 19, 49, 15)
         Me.Label1.Text = "Date"
         Me.Frame2.Controls.Add(Me.Label1)
-        Me.Frame2.Name = "Frame2"
-        Me.Frame2.SetBounds(7, 32, 573, 106)
-        Me.Frame2.Text = "Frame2"
-        Me.Controls.Add(Me.Frame2)
         Me.ExchangeRate.Name = "ExchangeRate"
         Me.ExchangeRate.SetBounds(271, 35, 128, 20)
         Me.ExchangeRate.ReadOnly = true
@@ -225,6 +206,25 @@ Partial Friend Class TransferhqLocoIncassoDonor
         Me.grossbirr.Name = "grossbirr"
         Me.grossbirr.SetBounds(271, 16, 128, 20)
         Me.Frame4.Controls.Add(Me.grossbirr)
+        Me.GroupBox1.Name = "GroupBox1"
+        Me.GroupBox1.SetBounds(10, 404, 200, 60)
+        Me.Controls.Add(Me.GroupBox1)
+        Me.Frame1.Name = "Frame1"
+        Me.Frame1.SetBounds(405, 8, 165, 49)
+        Me.Frame1.Text = "Contra Value in Euro"
+        Me.Frame4.Controls.Add(Me.Frame1)
+        Me.Frame4.Name = "Frame4"
+        Me.Frame4.SetBounds(7, 136, 573, 65)
+        Me.Frame4.Text = "Frame4"
+        Me.Controls.Add(Me.Frame4)
+        Me.Frame5.Name = "Frame5"
+        Me.Frame5.SetBounds(7, 200, 573, 126)
+        Me.Frame5.Text = "Frame5"
+        Me.Controls.Add(Me.Frame5)
+        Me.Frame2.Name = "Frame2"
+        Me.Frame2.SetBounds(7, 32, 573, 106)
+        Me.Frame2.Text = "Frame2"
+        Me.Controls.Add(Me.Frame2)
         Me.ClientSize = New System.Drawing.Size(985, 505)
         Me.Name = "TransferhqLocoIncassoDonor"
         Me.Text = "TransferhqLocoIncassoDonor"

@@ -63,19 +63,15 @@ Partial Class TransferhqToHq
         Me.Command4 = New System.Windows.Forms.Button()
         Me.SuspendLayout()
         Me.Command1.Name = "Command1"
-        Me.Command1.SetBounds(432, 16, 137, 57)
+        Me.Command1.SetBounds(434, 478, 137, 57)
         Me.Command1.Text = "Command1"
-        Me.Frame4.Controls.Add(Me.Command1)
+        Me.Controls.Add(Me.Command1)
         Me.DCBanca1.Name = "DCBanca1"
         Me.DCBanca1.SetBounds(95, 157, 627, 21)
         Me.Controls.Add(Me.DCBanca1)
         Me.DcSpese.Name = "DcSpese"
         Me.DcSpese.SetBounds(131, 393, 369, 21)
         Me.Controls.Add(Me.DcSpese)
-        Me.Frame5.Name = "Frame5"
-        Me.Frame5.SetBounds(282, 71, 440, 80)
-        Me.Frame5.Text = "Frame5"
-        Me.Controls.Add(Me.Frame5)
         Me.IdDataBilancio.Name = "IdDataBilancio"
         Me.IdDataBilancio.SetBounds(10, 553, 120, 20)
         Me.Controls.Add(Me.IdDataBilancio)
@@ -106,10 +102,6 @@ Partial Class TransferhqToHq
         Me.DataCombo3.Name = "DataCombo3"
         Me.DataCombo3.SetBounds(138, 553, 200, 21)
         Me.Controls.Add(Me.DataCombo3)
-        Me.Frame4.Name = "Frame4"
-        Me.Frame4.SetBounds(2, 462, 721, 81)
-        Me.Frame4.Text = "Frame4"
-        Me.Controls.Add(Me.Frame4)
         Me.Numerotransazione.Name = "Numerotransazione"
         Me.Numerotransazione.SetBounds(346, 553, 120, 20)
         Me.Controls.Add(Me.Numerotransazione)
@@ -191,9 +183,17 @@ Partial Class TransferhqToHq
         Me.Label21.SetBounds(-64, 0, 853, 30)
         Me.Controls.Add(Me.Label21)
         Me.Command4.Name = "Command4"
-        Me.Command4.SetBounds(576, 16, 137, 57)
+        Me.Command4.SetBounds(578, 478, 137, 57)
         Me.Command4.Text = "Command4"
-        Me.Frame4.Controls.Add(Me.Command4)
+        Me.Controls.Add(Me.Command4)
+        Me.Frame5.Name = "Frame5"
+        Me.Frame5.SetBounds(282, 71, 440, 80)
+        Me.Frame5.Text = "Frame5"
+        Me.Controls.Add(Me.Frame5)
+        Me.Frame4.Name = "Frame4"
+        Me.Frame4.SetBounds(2, 462, 721, 81)
+        Me.Frame4.Text = "Frame4"
+        Me.Controls.Add(Me.Frame4)
         Me.ClientSize = New System.Drawing.Size(1005, 615)
         Me.Name = "TransferhqToHq"
         Me.Text = "TransferhqToHq"

@@ -164,10 +164,6 @@ Partial Class Transferhq_IE
         Me.Label1.Name = "Label1"
         Me.Label1.SetBounds(1, 49, 57, 15)
         Me.Controls.Add(Me.Label1)
-        Me.Frame2.Name = "Frame2"
-        Me.Frame2.SetBounds(138, 568, 200, 60)
-        Me.Frame2.Text = "Frame2"
-        Me.Controls.Add(Me.Frame2)
         Me.CambiatiInforEuro.Name = "CambiatiInforEuro"
         Me.CambiatiInforEuro.SetBounds(230, 353, 89, 20)
         Me.Controls.Add(Me.CambiatiInforEuro)
@@ -223,17 +219,13 @@ Partial Class Transferhq_IE
         Me.Label18.Name = "Label18"
         Me.Label18.SetBounds(408, 333, 97, 17)
         Me.Controls.Add(Me.Label18)
-        Me.Frame4.Name = "Frame4"
-        Me.Frame4.SetBounds(2, 477, 721, 81)
-        Me.Frame4.Text = "Frame4"
-        Me.Controls.Add(Me.Frame4)
         Me.Numerotransazione.Name = "Numerotransazione"
         Me.Numerotransazione.SetBounds(554, 568, 120, 20)
         Me.Controls.Add(Me.Numerotransazione)
         Me.Command4.Name = "Command4"
-        Me.Command4.SetBounds(576, 16, 137, 57)
+        Me.Command4.SetBounds(578, 493, 137, 57)
         Me.Command4.Text = "Command4"
-        Me.Frame4.Controls.Add(Me.Command4)
+        Me.Controls.Add(Me.Command4)
         Me.Label10.Name = "Label10"
         Me.Label10.SetBounds(1, 123, 57, 15)
         Me.Controls.Add(Me.Label10)
@@ -260,9 +252,9 @@ Partial Class Transferhq_IE
         Me.v_Valuta.SetBounds(138, 634, 120, 20)
         Me.Controls.Add(Me.v_Valuta)
         Me.Command1.Name = "Command1"
-        Me.Command1.SetBounds(432, 16, 137, 57)
+        Me.Command1.SetBounds(434, 493, 137, 57)
         Me.Command1.Text = "Command1"
-        Me.Frame4.Controls.Add(Me.Command1)
+        Me.Controls.Add(Me.Command1)
         Me.Command2.Name = "Command2"
         Me.Command2.SetBounds(266, 634, 120, 30)
         Me.Controls.Add(Me.Command2)
@@ -306,6 +298,14 @@ Partial Class Transferhq_IE
         Me.Label13.Name = "Label13"
         Me.Label13.SetBounds(2, 212, 88, 15)
         Me.Controls.Add(Me.Label13)
+        Me.Frame2.Name = "Frame2"
+        Me.Frame2.SetBounds(138, 568, 200, 60)
+        Me.Frame2.Text = "Frame2"
+        Me.Controls.Add(Me.Frame2)
+        Me.Frame4.Name = "Frame4"
+        Me.Frame4.SetBounds(2, 477, 721, 81)
+        Me.Frame4.Text = "Frame4"
+        Me.Controls.Add(Me.Frame4)
         Me.Frame5.Name = "Frame5"
         Me.Frame5.SetBounds(282, 71, 440, 80)
         Me.Frame5.Text = "Frame5"

@@ -77,10 +77,6 @@ Partial Class TransfersHQCambiaValutaIECorr
         Me.Label8.SetBounds(180, 8, 89, 36)
         Me.Label8.Text = "Contra Value in Euro "
         Me.Frame5.Controls.Add(Me.Label8)
-        Me.Frame5.Name = "Frame5"
-        Me.Frame5.SetBounds(306, 55, 448, 76)
-        Me.Frame5.Text = "Change"
-        Me.Controls.Add(Me.Frame5)
         Me.Label19.Name = "Label19"
         Me.Label19.SetBounds(600, 64, 89, 37)
         Me.Label19.Text = "Exchange Rate"
@@ -129,10 +125,6 @@ Partial Class TransfersHQCambiaValutaIECorr
         Me.Label30.SetBounds(8, 182, 113, 15)
         Me.Label30.Text = "Change difference"
         Me.Frame7.Controls.Add(Me.Label30)
-        Me.Frame7.Name = "Frame7"
-        Me.Frame7.SetBounds(7, 202, 747, 223)
-        Me.Frame7.Text = "Currency received"
-        Me.Controls.Add(Me.Frame7)
         Me.Label26.Name = "Label26"
         Me.Label26.SetBounds(8, 39, 49, 15)
         Me.Label26.Text = "Rkd Nr."
@@ -311,6 +303,14 @@ Partial Class TransfersHQCambiaValutaIECorr
         Me.Command4.SetBounds(594, 18, 137, 57)
         Me.Command4.Text = "Command4"
         Me.Frame4.Controls.Add(Me.Command4)
+        Me.Frame5.Name = "Frame5"
+        Me.Frame5.SetBounds(306, 55, 448, 76)
+        Me.Frame5.Text = "Change"
+        Me.Controls.Add(Me.Frame5)
+        Me.Frame7.Name = "Frame7"
+        Me.Frame7.SetBounds(7, 202, 747, 223)
+        Me.Frame7.Text = "Currency received"
+        Me.Controls.Add(Me.Frame7)
         Me.Frame4.Name = "Frame4"
         Me.Frame4.SetBounds(7, 431, 747, 81)
         Me.Frame4.Text = "Frame4"

@@ -111,10 +111,6 @@ Partial Class TransfersInviaPR
         Me.Label18.Name = "Label18"
         Me.Label18.SetBounds(408, 333, 97, 17)
         Me.Controls.Add(Me.Label18)
-        Me.Frame4.Name = "Frame4"
-        Me.Frame4.SetBounds(2, 477, 721, 81)
-        Me.Frame4.Text = "Frame4"
-        Me.Controls.Add(Me.Frame4)
         Me.Label11.Name = "Label11"
         Me.Label11.SetBounds(356, 298, 57, 15)
         Me.Controls.Add(Me.Label11)
@@ -128,16 +124,16 @@ Partial Class TransfersInviaPR
         Me.ComboLingua.SetBounds(0, 2, 41, 21)
         Me.Controls.Add(Me.ComboLingua)
         Me.Command4.Name = "Command4"
-        Me.Command4.SetBounds(576, 16, 137, 57)
+        Me.Command4.SetBounds(578, 493, 137, 57)
         Me.Command4.Text = "Command4"
-        Me.Frame4.Controls.Add(Me.Command4)
+        Me.Controls.Add(Me.Command4)
         Me.Numerotransazione.Name = "Numerotransazione"
         Me.Numerotransazione.SetBounds(426, 568, 120, 20)
         Me.Controls.Add(Me.Numerotransazione)
         Me.Command1.Name = "Command1"
-        Me.Command1.SetBounds(432, 16, 137, 57)
+        Me.Command1.SetBounds(434, 493, 137, 57)
         Me.Command1.Text = "Command1"
-        Me.Frame4.Controls.Add(Me.Command1)
+        Me.Controls.Add(Me.Command1)
         Me.Check3.Name = "Check3"
         Me.Check3.SetBounds(554, 568, 180, 20)
         Me.Check3.Text = "Check3"
@@ -175,10 +171,6 @@ Partial Class TransfersInviaPR
         Me.Label12.Name = "Label12"
         Me.Label12.SetBounds(262, 8, 81, 37)
         Me.Frame5.Controls.Add(Me.Label12)
-        Me.Frame5.Name = "Frame5"
-        Me.Frame5.SetBounds(282, 71, 440, 80)
-        Me.Frame5.Text = "Frame5"
-        Me.Controls.Add(Me.Frame5)
         Me.Iddate.Name = "Iddate"
         Me.Iddate.SetBounds(57, 46, 73, 20)
         Me.Controls.Add(Me.Iddate)
@@ -209,6 +201,14 @@ Partial Class TransfersInviaPR
         Me.Label1.Name = "Label1"
         Me.Label1.SetBounds(1, 49, 57, 15)
         Me.Controls.Add(Me.Label1)
+        Me.Frame4.Name = "Frame4"
+        Me.Frame4.SetBounds(2, 477, 721, 81)
+        Me.Frame4.Text = "Frame4"
+        Me.Controls.Add(Me.Frame4)
+        Me.Frame5.Name = "Frame5"
+        Me.Frame5.SetBounds(282, 71, 440, 80)
+        Me.Frame5.Text = "Frame5"
+        Me.Controls.Add(Me.Frame5)
         Me.Frame2.Name = "Frame2"
         Me.Frame2.SetBounds(760, 595, 200, 60)
         Me.Frame2.Text = "Frame2"

@@ -68,10 +68,6 @@ Partial Class TransfersLoanHq
         Me.DataCombo3.Name = "DataCombo3"
         Me.DataCombo3.SetBounds(10, 568, 200, 21)
         Me.Controls.Add(Me.DataCombo3)
-        Me.Frame4.Name = "Frame4"
-        Me.Frame4.SetBounds(2, 477, 721, 81)
-        Me.Frame4.Text = "Frame4"
-        Me.Controls.Add(Me.Frame4)
         Me.Label7.Name = "Label7"
         Me.Label7.SetBounds(133, 49, 95, 15)
         Me.Controls.Add(Me.Label7)
@@ -103,16 +99,16 @@ Partial Class TransfersLoanHq
         Me.ComboLingua.SetBounds(0, 2, 41, 21)
         Me.Controls.Add(Me.ComboLingua)
         Me.Command4.Name = "Command4"
-        Me.Command4.SetBounds(576, 16, 137, 57)
+        Me.Command4.SetBounds(578, 493, 137, 57)
         Me.Command4.Text = "Command4"
-        Me.Frame4.Controls.Add(Me.Command4)
+        Me.Controls.Add(Me.Command4)
         Me.Numerotransazione.Name = "Numerotransazione"
         Me.Numerotransazione.SetBounds(218, 568, 120, 20)
         Me.Controls.Add(Me.Numerotransazione)
         Me.Command1.Name = "Command1"
-        Me.Command1.SetBounds(432, 16, 137, 57)
+        Me.Command1.SetBounds(434, 493, 137, 57)
         Me.Command1.Text = "Command1"
-        Me.Frame4.Controls.Add(Me.Command1)
+        Me.Controls.Add(Me.Command1)
         Me.Check3.Name = "Check3"
         Me.Check3.SetBounds(346, 568, 180, 20)
         Me.Check3.Text = "Check3"
@@ -150,10 +146,6 @@ Partial Class TransfersLoanHq
         Me.Label12.Name = "Label12"
         Me.Label12.SetBounds(262, 8, 81, 37)
         Me.Frame5.Controls.Add(Me.Label12)
-        Me.Frame5.Name = "Frame5"
-        Me.Frame5.SetBounds(282, 71, 440, 80)
-        Me.Frame5.Text = "Frame5"
-        Me.Controls.Add(Me.Frame5)
         Me.Iddate.Name = "Iddate"
         Me.Iddate.SetBounds(57, 46, 73, 20)
         Me.Controls.Add(Me.Iddate)
@@ -184,6 +176,14 @@ Partial Class TransfersLoanHq
         Me.Label1.Name = "Label1"
         Me.Label1.SetBounds(1, 49, 57, 15)
         Me.Controls.Add(Me.Label1)
+        Me.Frame4.Name = "Frame4"
+        Me.Frame4.SetBounds(2, 477, 721, 81)
+        Me.Frame4.Text = "Frame4"
+        Me.Controls.Add(Me.Frame4)
+        Me.Frame5.Name = "Frame5"
+        Me.Frame5.SetBounds(282, 71, 440, 80)
+        Me.Frame5.Text = "Frame5"
+        Me.Controls.Add(Me.Frame5)
         Me.Frame2.Name = "Frame2"
         Me.Frame2.SetBounds(632, 595, 200, 60)
         Me.Frame2.Text = "Frame2"

@@ -121,10 +121,6 @@ Partial Class TransfersProjToOng
         Me.Label17 = New System.Windows.Forms.Label()
         Me.Label30 = New System.Windows.Forms.Label()
         Me.SuspendLayout()
-        Me.Frame4.Name = "Frame4"
-        Me.Frame4.SetBounds(2, 477, 721, 81)
-        Me.Frame4.Text = "Frame4"
-        Me.Controls.Add(Me.Frame4)
         Me.Numerotransazione_D.Name = "Numerotransazione_D"
         Me.Numerotransazione_D.SetBounds(10, 568, 120, 20)
         Me.Controls.Add(Me.Numerotransazione_D)
@@ -185,10 +181,6 @@ Partial Class TransfersProjToOng
         Me.Iddate.Name = "Iddate"
         Me.Iddate.SetBounds(57, 46, 73, 20)
         Me.Controls.Add(Me.Iddate)
-        Me.Frame5.Name = "Frame5"
-        Me.Frame5.SetBounds(282, 71, 440, 80)
-        Me.Frame5.Text = "Change"
-        Me.Controls.Add(Me.Frame5)
         Me.Lifo.Name = "Lifo"
         Me.Lifo.SetBounds(343, 48, 89, 20)
         Me.Lifo.ReadOnly = True
@@ -256,10 +248,6 @@ Partial Class TransfersProjToOng
         Me.Label8.SetBounds(170, 8, 89, 37)
         Me.Label8.Text = "Contra Value in Euro "
         Me.Frame5.Controls.Add(Me.Label8)
-        Me.Frame7.Name = "Frame7"
-        Me.Frame7.SetBounds(4, 250, 719, 221)
-        Me.Frame7.Text = "Currency received"
-        Me.Controls.Add(Me.Frame7)
         Me.ExchangeRate_C.Name = "ExchangeRate_C"
         Me.ExchangeRate_C.SetBounds(598, 103, 89, 20)
         Me.ExchangeRate_C.ReadOnly = True
@@ -360,6 +348,18 @@ Partial Class TransfersProjToOng
         Me.Label30.SetBounds(8, 181, 113, 15)
         Me.Label30.Text = "Change difference"
         Me.Frame7.Controls.Add(Me.Label30)
+        Me.Frame4.Name = "Frame4"
+        Me.Frame4.SetBounds(2, 477, 721, 81)
+        Me.Frame4.Text = "Frame4"
+        Me.Controls.Add(Me.Frame4)
+        Me.Frame5.Name = "Frame5"
+        Me.Frame5.SetBounds(282, 71, 440, 80)
+        Me.Frame5.Text = "Change"
+        Me.Controls.Add(Me.Frame5)
+        Me.Frame7.Name = "Frame7"
+        Me.Frame7.SetBounds(4, 250, 719, 221)
+        Me.Frame7.Text = "Currency received"
+        Me.Controls.Add(Me.Frame7)
         Me.ClientSize = New System.Drawing.Size(1005, 604)
         Me.Name = "TransfersProjToOng"
         Me.Text = "TransfersProjToOng"

@@ -220,10 +220,6 @@ Partial Class TransfersProjToOngCor
         Me.Label19.SetBounds(600, 64, 89, 37)
         Me.Label19.Text = "Exchange Rate"
         Me.Frame7.Controls.Add(Me.Label19)
-        Me.Frame7.Name = "Frame7"
-        Me.Frame7.SetBounds(7, 202, 747, 223)
-        Me.Frame7.Text = "Currency received"
-        Me.Controls.Add(Me.Frame7)
         Me.ExchangeRate.Name = "ExchangeRate"
         Me.ExchangeRate.SetBounds(270, 47, 81, 20)
         Me.ExchangeRate.ReadOnly = True
@@ -293,10 +289,6 @@ Partial Class TransfersProjToOngCor
         Me.Label15.Name = "Label15"
         Me.Label15.SetBounds(10, 549, 150, 20)
         Me.Controls.Add(Me.Label15)
-        Me.Frame5.Name = "Frame5"
-        Me.Frame5.SetBounds(306, 55, 448, 76)
-        Me.Frame5.Text = "Change"
-        Me.Controls.Add(Me.Frame5)
         Me.Iddate.Name = "Iddate"
         Me.Iddate.SetBounds(63, 32, 81, 20)
         Me.Controls.Add(Me.Iddate)
@@ -330,10 +322,6 @@ Partial Class TransfersProjToOngCor
         Me.Label26.SetBounds(8, 39, 49, 15)
         Me.Label26.Text = "Rkd Nr."
         Me.Frame4.Controls.Add(Me.Label26)
-        Me.Frame4.Name = "Frame4"
-        Me.Frame4.SetBounds(7, 431, 747, 81)
-        Me.Frame4.Text = "Frame4"
-        Me.Controls.Add(Me.Frame4)
         Me.ComboSedeAmm.Name = "ComboSedeAmm"
         Me.ComboSedeAmm.SetBounds(63, 100, 209, 21)
         Me.Controls.Add(Me.ComboSedeAmm)
@@ -373,6 +361,18 @@ Partial Class TransfersProjToOngCor
         Me.DataCombo2.Name = "DataCombo2"
         Me.DataCombo2.SetBounds(56, 101, 73, 21)
         Me.Frame7.Controls.Add(Me.DataCombo2)
+        Me.Frame7.Name = "Frame7"
+        Me.Frame7.SetBounds(7, 202, 747, 223)
+        Me.Frame7.Text = "Currency received"
+        Me.Controls.Add(Me.Frame7)
+        Me.Frame5.Name = "Frame5"
+        Me.Frame5.SetBounds(306, 55, 448, 76)
+        Me.Frame5.Text = "Change"
+        Me.Controls.Add(Me.Frame5)
+        Me.Frame4.Name = "Frame4"
+        Me.Frame4.SetBounds(7, 431, 747, 81)
+        Me.Frame4.Text = "Frame4"
+        Me.Controls.Add(Me.Frame4)
         Me.ClientSize = New System.Drawing.Size(876, 585)
         Me.Name = "TransfersProjToOngCor"
         Me.Text = "TransfersProjToOngCor"

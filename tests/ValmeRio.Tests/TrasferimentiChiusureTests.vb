@@ -50,8 +50,12 @@ Public Class TrasferimentiChiusureTests
         Azienda.Campo("ApriDbSede", "NomeUserNpw") = ""
         Azienda.Campo("ApriDbSede", "NomePc") = Environment.MachineName.Split("."c)(0)
         Azienda.ModaliChiuse(Sub() Azienda.Chiama("ApriDbSede", "Apri_Sede", Ditta.Id))
+        Azienda.Chiama("Identificasede", "IdSedeGlobal")
         For Each diritto In {"AB_Inserisci", "AB_Cancella", "AB_Bilancio", "AB_DataBilancio", "Amministratore"}
             Azienda.Campo("AbilitazioneUtente", diritto) = True
+        Next
+        For Each corrente In {"N_transizione", "Sede_Passaggio", "Id_Transferhq"}
+            Azienda.Campo("VariabiliComuni", corrente) = 0
         Next
         Azienda.Campo("Funzioni_datadefinitiva", "Id_DataBilancio") = Azienda.Chiama("Funzioni_datadefinitiva", "F_DataBilancio")
         Azienda.Campo("Funzioni_datadefinitiva", "Id_DataChiusuraEsercizio") = Azienda.Chiama("Funzioni_datadefinitiva", "F_DataChiusuraEsercizio")
@@ -148,5 +152,26 @@ Public Class TrasferimentiChiusureTests
         Assert.Contains(CStr(Azienda.Chiama("ModuleTraduzioni", "S_InfoRcdNr")) & numero, messaggi)
         ' The bank to the funds sent between branches (Sitgen 32); funds sent to transfers.
         Assert.Equal("100:0-1000 200:1000-0 210:0-1000 240:1000-0", Movimenti(numero))
+    End Sub
+
+    <Fact>
+    Public Sub UnInvioFondiSiCorreggeDallaSuaMaschera()
+        Clic(InvioFondi("18/03/2024"), "Command1")
+        Dim numero = Ultima()
+        Azienda.ChiudiForm()
+        ' A ledger row chosen for correction, as the ledger views hand it on.
+        Azienda.Campo("VariabiliComuni", "N_transizione") = numero
+        Azienda.Campo("VariabiliComuni", "Sede_Passaggio") = 1
+        Dim messaggi = Azienda.ModaliChiuse(Sub() Azienda.Chiama("ChiamaCorrezioneContabilità", "Correggi_Contabilità"))
+        Assert.True(Azienda.Visibile("TransfersInviaPR"), String.Join("|", messaggi))
+        Dim f = Azienda.Maschera("TransfersInviaPR")
+        Assert.Equal("1000", Val(Controllo(f, "NetTransferred").Text.Replace(".", "").Replace(",", ".")).ToString())
+        For Each importo In {"NetTransferred", "grossbirr", "received"}
+            Controllo(f, importo).Text = "800"
+        Next
+        Dim esito = Clic(f, "Command1")
+        Assert.Contains(CStr(Azienda.Chiama("ModuleTraduzioni", "S_InfoRcdNr")) & numero, esito)
+        Assert.Equal("100:0-800 200:800-0 210:0-800 220:800-0", Movimenti(numero))
+        Assert.False(Azienda.Visibile("TransfersInviaPR"))
     End Sub
 End Class
