@@ -2,20 +2,20 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' The closing and transfer forms of ValmeRio on a company made on the stand-in: head office Roma
+''' A company made on the stand-in for the closing and transfer forms of ValmeRio: head office Roma
 ''' and branch Nairobi, the NGO project 10000001 (books closed on 31/12/2023) and a project of the
-''' branch, a bank account and the transfers account that the Sitgen table names. Each test opens
-''' its form as the menu or hub does (TreatForms.LoadForm) and runs its main button.
+''' branch, a bank account and the accounts that the Sitgen tables name. Each test opens its form as
+''' the menu or hub does (TreatForms.LoadForm or the menu's button) and runs its main button.
 ''' </summary>
-Public Class TrasferimentiChiusureTests
-    Implements IClassFixture(Of Azienda), IDisposable
+Public MustInherit Class Contabilita
+    Implements IDisposable
 
-    Private ReadOnly Ditta As Azienda
-    Private Shared Preparata As String
+    Protected ReadOnly Ditta As Azienda
+    Private Shared ReadOnly Preparate As New HashSet(Of String)
 
-    Public Sub New(ditta As Azienda)
+    Protected Sub New(ditta As Azienda)
         Me.Ditta = ditta
-        If Preparata <> ditta.Db Then
+        If Preparate.Add(ditta.Db) Then
             Dim db = ditta.Db
             Azienda.Sql(db, "insert into elencosedi (Città) values (@p0)", "Roma")
             Azienda.Sql(db, "insert into elencosedi (Città) values (@p0)", "Nairobi")
@@ -35,7 +35,6 @@ Public Class TrasferimentiChiusureTests
             ' The views the login makes (About runs CreaTutte).
             ApriAzienda()
             Azienda.ModaliChiuse(Sub() Azienda.Chiama("CreaViewes_14", "CreaTutte"))
-            Preparata = db
         End If
         ApriAzienda()
     End Sub
@@ -46,7 +45,7 @@ Public Class TrasferimentiChiusureTests
 
     ''' <summary>The company open for this computer, as Apri_Sede opens it, and the user's rights and
     ''' closing dates as the login and the menu Avvio_contabilita set them.</summary>
-    Private Sub ApriAzienda()
+    Protected Sub ApriAzienda()
         Azienda.Campo("ApriDbSede", "NomeUserNpw") = ""
         Azienda.Campo("ApriDbSede", "NomePc") = Environment.MachineName.Split("."c)(0)
         Azienda.ModaliChiuse(Sub() Azienda.Chiama("ApriDbSede", "Apri_Sede", Ditta.Id))
@@ -61,40 +60,47 @@ Public Class TrasferimentiChiusureTests
         Azienda.Campo("Funzioni_datadefinitiva", "Id_DataChiusuraEsercizio") = Azienda.Chiama("Funzioni_datadefinitiva", "F_DataChiusuraEsercizio")
     End Sub
 
-    Private Shared Function Controllo(f As Form, nome As String) As Control
+    Protected Shared Function Controllo(f As Form, nome As String) As Control
         Return f.Controls.Find(nome, True)(0)
     End Function
 
     ''' <summary>Picks the list entry whose value is given, as a user's choice in the combo does.</summary>
-    Private Shared Sub Scegli(f As Form, combo As String, valore As Object)
+    Protected Shared Sub Scegli(f As Form, combo As String, valore As Object)
         Dim c = CType(Controllo(f, combo), ComboBox)
         c.SelectedValue = valore
         Azienda.Evento(c, "OnSelectionChangeCommitted", EventArgs.Empty)
     End Sub
 
-    Private Shared Function Clic(f As Form, bottone As String) As List(Of String)
-        Return Azienda.ModaliChiuse(Sub() CType(Controllo(f, bottone), Button).PerformClick())
+    ''' <summary>Clicks a button as the user does, first bringing forward the tab pages it is on.</summary>
+    Protected Shared Function Clic(f As Form, bottone As String) As List(Of String)
+        Dim b = Controllo(f, bottone)
+        Dim c = b.Parent
+        While c IsNot Nothing
+            If TypeOf c Is TabPage Then CType(c.Parent, TabControl).SelectedTab = CType(c, TabPage)
+            c = c.Parent
+        End While
+        Return Azienda.ModaliChiuse(Sub() CType(b, Button).PerformClick())
     End Function
 
     ''' <summary>Opens a form as its hub does and returns it.</summary>
-    Private Shared Function Apri(nome As String) As Form
+    Protected Shared Function Apri(nome As String) As Form
         Azienda.ModaliChiuse(Sub() Azienda.Chiama("TreatForms", "LoadForm", nome, True))
         Return Azienda.Maschera(nome)
     End Function
 
     ''' <summary>The lines of a transaction as "account:euro in-euro out", by account.</summary>
-    Private Function Ultima() As Integer
+    Protected Function Ultima() As Integer
         Return CInt(Azienda.Sql(Ditta.Db, "select max(numerotransazione) from partitadoppia").Rows(0)(0))
     End Function
 
-    Private Function Movimenti(numero As Object) As String
+    Protected Function Movimenti(numero As Object) As String
         Dim t = Azienda.Sql(Ditta.Db, "select idconto, eurodepositi, europrelievi from partitadoppia where numerotransazione = @p0 order by idconto, eurodepositi", numero)
         Return String.Join(" ", t.Rows.Cast(Of DataRow).Select(Function(r) CInt(r(0)) & ":" & CDec(r(1)).ToString("0") & "-" & CDec(r(2)).ToString("0")))
     End Function
 
     ''' <summary>Fills a transfer form (TransfersInviaPR unless named) as a user sending funds from Roma's bank to the Nairobi
     ''' project does; the dates are given.</summary>
-    Private Shared Function InvioFondi(data As String, Optional maschera As String = "TransfersInviaPR") As Form
+    Protected Shared Function InvioFondi(data As String, Optional maschera As String = "TransfersInviaPR") As Form
         Dim f = Apri(maschera)
         Controllo(f, "IdDataBilancio").Text = data
         Controllo(f, "Iddate").Text = data
@@ -110,6 +116,16 @@ Public Class TrasferimentiChiusureTests
         Controllo(f, "Bankcharges").Text = ""
         Return f
     End Function
+End Class
+
+''' <summary>The transfer forms: funds sent, brought back, lent, and corrected.</summary>
+Public Class TrasferimentiTests
+    Inherits Contabilita
+    Implements IClassFixture(Of Azienda)
+
+    Public Sub New(ditta As Azienda)
+        MyBase.New(ditta)
+    End Sub
 
     <Fact>
     Public Sub InvioFondiAllaSedeRegistraBancaEConto()
@@ -173,5 +189,69 @@ Public Class TrasferimentiChiusureTests
         Assert.Contains(CStr(Azienda.Chiama("ModuleTraduzioni", "S_InfoRcdNr")) & numero, esito)
         Assert.Equal("100:0-800 200:800-0 210:0-800 220:800-0", Movimenti(numero))
         Assert.False(Azienda.Visibile("TransfersInviaPR"))
+    End Sub
+End Class
+
+''' <summary>The closings of the accounting period, opened from the book-keeping menu.</summary>
+Public Class ChiusureTests
+    Inherits Contabilita
+    Implements IClassFixture(Of Azienda)
+
+    Public Sub New(ditta As Azienda)
+        MyBase.New(ditta)
+    End Sub
+
+    ''' <summary>Avvio_contabilita as the main menu opens it, and the answers to its message boxes.</summary>
+    Private Shared Function Menu(bottone As String) As List(Of String)
+        Dim m = Apri("Avvio_contabilita")
+        Return Clic(m, bottone)
+    End Function
+
+    <Fact>
+    Public Sub LaChiusuraAutomaticaDeiDebitoriVuoleIlContoTransitorio()
+        Dim messaggi = Menu("Button18")
+        Assert.Contains(CStr(Azienda.Chiama("ModuleTraduzioni", "S_WarnTransitorioEco")), messaggi)
+        Assert.False(Azienda.Visibile("ChiusuraDebitoriCAuto"))
+    End Sub
+
+    <Fact>
+    Public Sub LaChiusuraDellEsercizioVuoleIlDirittoDiBilancio()
+        Azienda.Campo("AbilitazioneUtente", "AB_Bilancio") = False
+        Dim messaggi = Menu("Command63")
+        Assert.Contains(CStr(Azienda.Chiama("ModuleTraduzioni", "S_NonAutorizzato")), messaggi)
+        Assert.False(Azienda.Visibile("ChiusuraBilancio"))
+    End Sub
+
+    <Fact>
+    Public Sub LaChiusuraDellEsercizioRegistraChiusureEApertureEChiudeIlPeriodo()
+        Dim db = Ditta.Db
+        ' The accounts of the closing in the Sitgen table: opening (1), economic closing (2), result
+        ' of the year (3, 4), balance-sheet closing (5); an expense paid by the bank in 2024.
+        For Each conto In {New Object() {301, "Apertura", 1, 5}, New Object() {302, "Chiusura economica", 2, 5}, New Object() {303, "Avanzo economico", 3, 1},
+                           New Object() {304, "Avanzo patrimoniale", 4, 2}, New Object() {305, "Chiusura patrimoniale", 5, 5}, New Object() {400, "Affitti", 0, 1}}
+            Azienda.Sql(db, "insert into conti (IdConto, NomeConto, ContoReport, IdChiave, IdProgetto, IdGruppoCoge, IdMastro, IDTipoConto) values (@p0, @p1, @p2, @p2, 10000001, 52, @p3, 1)", conto(0), conto(1), "Z." & CStr(conto(0)), conto(3))
+            If CInt(conto(2)) > 0 Then Azienda.Sql(db, "insert into TabellaContiUtili (ID, IDConto, Description) values (@p0, @p1, @p2)", conto(2), conto(0), conto(1))
+        Next
+        For Each riga In {New Object() {400, 300, 0}, New Object() {100, 0, 300}}
+            Azienda.Sql(db, "insert into partitadoppia (NumeroTransazione, IdSede, DataTransazione, DataReport, IdConto, IdGruppo, IdProgetto, IdProgettoRendiconto, IdValuta, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi, Description, IdSedeCompetenza) values (900, 1, @p0, @p0, @p1, 52, 10000001, 10000001, 1001, @p2, @p3, @p2, @p3, @p4, 1)", New Date(2024, 5, 10), riga(0), riga(1), riga(2), "Affitto")
+        Next
+        ' Funds sent to the branch in 2024, which makes the company's transaction counter.
+        Clic(InvioFondi("15/03/2024"), "Command1")
+        Azienda.ChiudiForm()
+        Menu("Command63")
+        Assert.True(Azienda.Visibile("ChiusuraBilancio"))
+        Dim f = Azienda.Maschera("ChiusuraBilancio")
+        Controllo(f, "DataInizioPeriodo").Text = "01/01/2024"
+        Dim data = Controllo(f, "DataDefinitiva")
+        data.Text = "31/12/2024"
+        Azienda.ModaliChiuse(Sub() Azienda.Evento(data, "OnKeyPress", New KeyPressEventArgs(ChrW(13))))
+        Clic(f, "Button15")
+        Dim registra = Clic(f, "Button17")
+        Assert.Equal(New Date(2024, 12, 31), CDate(Azienda.Sql(db, "select IdDataBilancio from progetti where id = 10000001").Rows(0)(0)))
+        ' Every account is closed on 31/12/2024; the balance-sheet ones open again on 1/1/2025.
+        Dim saldi = Function(dal As Date, al As Date) String.Join(" ", Azienda.Sql(db, "select idconto, sum(eurodepositi - europrelievi) from partitadoppia where datatransazione between @p0 and @p1 and idconto in (100, 200, 210, 220, 400) group by idconto order by idconto", dal, al).Rows.Cast(Of DataRow).Select(Function(r) CInt(r(0)) & ":" & CDec(r(1)).ToString("0")))
+        Assert.Equal("100:0 200:0 210:0 220:0 400:0", saldi(New Date(2024, 1, 1), New Date(2024, 12, 31)))
+        Assert.Equal("100:-1300 200:1000 210:-1000 220:1000", saldi(New Date(2025, 1, 1), New Date(2025, 1, 1)))
+        Assert.Contains(CStr(Azienda.Chiama("ModuleTraduzioni", "S_SalvoPn")), registra)
     End Sub
 End Class
