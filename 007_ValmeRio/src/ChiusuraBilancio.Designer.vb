@@ -45,100 +45,100 @@ Partial Class ChiusuraBilancio
         Me.Label21 = New System.Windows.Forms.Label()
         Me.SuspendLayout()
         Me.Button24.Name = "Button24"
-        Me.Button24.SetBounds(10, 10, 120, 30)
+        Me.Button24.SetBounds(10, 10, 150, 30)
         Me.Controls.Add(Me.Button24)
         Me.Button1.Name = "Button1"
-        Me.Button1.SetBounds(138, 10, 120, 30)
+        Me.Button1.SetBounds(168, 10, 150, 30)
         Me.Controls.Add(Me.Button1)
         Me.ComboLingua.Name = "ComboLingua"
-        Me.ComboLingua.SetBounds(266, 10, 200, 21)
+        Me.ComboLingua.SetBounds(326, 10, 200, 21)
         Me.Controls.Add(Me.ComboLingua)
         Me.DataDefinitiva.Name = "DataDefinitiva"
-        Me.DataDefinitiva.SetBounds(474, 10, 120, 20)
+        Me.DataDefinitiva.SetBounds(692, 10, 120, 20)
         Me.Controls.Add(Me.DataDefinitiva)
         Me.DataInizioPeriodo.Name = "DataInizioPeriodo"
-        Me.DataInizioPeriodo.SetBounds(602, 10, 120, 20)
+        Me.DataInizioPeriodo.SetBounds(168, 46, 120, 20)
         Me.Controls.Add(Me.DataInizioPeriodo)
         Me.Label2.Name = "Label2"
-        Me.Label2.SetBounds(730, 10, 150, 20)
+        Me.Label2.SetBounds(534, 10, 150, 20)
         Me.Controls.Add(Me.Label2)
         Me.Label1.Name = "Label1"
         Me.Label1.SetBounds(10, 46, 150, 20)
         Me.Controls.Add(Me.Label1)
         Me.Command1.Name = "Command1"
-        Me.Command1.SetBounds(10, 10, 120, 30)
+        Me.Command1.SetBounds(10, 10, 150, 30)
         Me.Command1.Text = "Command1"
         Me._SSTab1_TabPage0.Controls.Add(Me.Command1)
         Me.Label7.Name = "Label7"
-        Me.Label7.SetBounds(138, 10, 150, 20)
+        Me.Label7.SetBounds(168, 10, 150, 20)
         Me._SSTab1_TabPage0.Controls.Add(Me.Label7)
         Me.Label5.Name = "Label5"
-        Me.Label5.SetBounds(296, 10, 150, 20)
+        Me.Label5.SetBounds(326, 10, 150, 20)
         Me._SSTab1_TabPage0.Controls.Add(Me.Label5)
         Me.Label8.Name = "Label8"
-        Me.Label8.SetBounds(454, 10, 150, 20)
+        Me.Label8.SetBounds(484, 10, 150, 20)
         Me._SSTab1_TabPage0.Controls.Add(Me.Label8)
         Me.Label6.Name = "Label6"
-        Me.Label6.SetBounds(612, 10, 150, 20)
+        Me.Label6.SetBounds(642, 10, 150, 20)
         Me._SSTab1_TabPage0.Controls.Add(Me.Label6)
         Me.Label9.Name = "Label9"
-        Me.Label9.SetBounds(770, 10, 150, 20)
+        Me.Label9.SetBounds(800, 10, 150, 20)
         Me._SSTab1_TabPage0.Controls.Add(Me.Label9)
         Me.ProgressBar1.Name = "ProgressBar1"
-        Me.ProgressBar1.SetBounds(10, 46, 950, 16)
+        Me.ProgressBar1.SetBounds(10, 118, 950, 16)
         Me._SSTab1_TabPage0.Controls.Add(Me.ProgressBar1)
         Me.ProgressBar2.Name = "ProgressBar2"
-        Me.ProgressBar2.SetBounds(10, 68, 950, 16)
+        Me.ProgressBar2.SetBounds(10, 140, 950, 16)
         Me._SSTab1_TabPage0.Controls.Add(Me.ProgressBar2)
         Me.PassiText2.Name = "PassiText2"
-        Me.PassiText2.SetBounds(10, 90, 120, 20)
+        Me.PassiText2.SetBounds(10, 46, 120, 20)
         Me._SSTab1_TabPage0.Controls.Add(Me.PassiText2)
         Me.PassiText1.Name = "PassiText1"
-        Me.PassiText1.SetBounds(138, 90, 120, 20)
+        Me.PassiText1.SetBounds(138, 46, 120, 20)
         Me._SSTab1_TabPage0.Controls.Add(Me.PassiText1)
         Me.Command14.Name = "Command14"
-        Me.Command14.SetBounds(266, 90, 120, 30)
+        Me.Command14.SetBounds(266, 46, 150, 30)
         Me._SSTab1_TabPage0.Controls.Add(Me.Command14)
         Me.Button15.Name = "Button15"
-        Me.Button15.SetBounds(394, 90, 120, 30)
+        Me.Button15.SetBounds(424, 46, 150, 30)
         Me._SSTab1_TabPage0.Controls.Add(Me.Button15)
         Me.Button17.Name = "Button17"
-        Me.Button17.SetBounds(522, 90, 120, 30)
+        Me.Button17.SetBounds(582, 46, 150, 30)
         Me._SSTab1_TabPage0.Controls.Add(Me.Button17)
         Me.Button14.Name = "Button14"
-        Me.Button14.SetBounds(650, 90, 120, 30)
+        Me.Button14.SetBounds(740, 46, 150, 30)
         Me._SSTab1_TabPage0.Controls.Add(Me.Button14)
         Me.Button16.Name = "Button16"
-        Me.Button16.SetBounds(778, 90, 120, 30)
+        Me.Button16.SetBounds(10, 82, 150, 30)
         Me._SSTab1_TabPage0.Controls.Add(Me.Button16)
         Me.Contatore.Name = "Contatore"
-        Me.Contatore.SetBounds(10, 126, 120, 20)
+        Me.Contatore.SetBounds(168, 82, 120, 20)
         Me._SSTab1_TabPage0.Controls.Add(Me.Contatore)
         Me._SSTab1_TabPage0.Name = "_SSTab1_TabPage0"
         Me.SSTab1.Controls.Add(Me._SSTab1_TabPage0)
         Me.Command2.Name = "Command2"
-        Me.Command2.SetBounds(10, 10, 120, 30)
+        Me.Command2.SetBounds(10, 10, 150, 30)
         Me._SSTab1_TabPage1.Controls.Add(Me.Command2)
         Me.Command3.Name = "Command3"
-        Me.Command3.SetBounds(138, 10, 120, 30)
+        Me.Command3.SetBounds(168, 10, 150, 30)
         Me._SSTab1_TabPage1.Controls.Add(Me.Command3)
         Me.Command15.Name = "Command15"
-        Me.Command15.SetBounds(266, 10, 120, 30)
+        Me.Command15.SetBounds(326, 10, 150, 30)
         Me._SSTab1_TabPage1.Controls.Add(Me.Command15)
         Me.Command18.Name = "Command18"
-        Me.Command18.SetBounds(394, 10, 120, 30)
+        Me.Command18.SetBounds(484, 10, 150, 30)
         Me._SSTab1_TabPage1.Controls.Add(Me.Command18)
         Me.Command12.Name = "Command12"
-        Me.Command12.SetBounds(522, 10, 120, 30)
+        Me.Command12.SetBounds(642, 10, 150, 30)
         Me._SSTab1_TabPage1.Controls.Add(Me.Command12)
         Me.Command11.Name = "Command11"
-        Me.Command11.SetBounds(650, 10, 120, 30)
+        Me.Command11.SetBounds(800, 10, 150, 30)
         Me._SSTab1_TabPage1.Controls.Add(Me.Command11)
         Me.Command16.Name = "Command16"
-        Me.Command16.SetBounds(778, 10, 120, 30)
+        Me.Command16.SetBounds(10, 46, 150, 30)
         Me._SSTab1_TabPage1.Controls.Add(Me.Command16)
         Me.Command17.Name = "Command17"
-        Me.Command17.SetBounds(10, 46, 120, 30)
+        Me.Command17.SetBounds(168, 46, 150, 30)
         Me._SSTab1_TabPage1.Controls.Add(Me.Command17)
         Me._SSTab1_TabPage1.Name = "_SSTab1_TabPage1"
         Me.SSTab1.Controls.Add(Me._SSTab1_TabPage1)
@@ -146,7 +146,7 @@ Partial Class ChiusuraBilancio
         Me.SSTab1.SetBounds(5, 76, 990, 340)
         Me.Controls.Add(Me.SSTab1)
         Me.Label21.Name = "Label21"
-        Me.Label21.SetBounds(168, 46, 150, 20)
+        Me.Label21.SetBounds(296, 46, 150, 20)
         Me.Controls.Add(Me.Label21)
         Me.ClientSize = New System.Drawing.Size(1010, 431)
         Me.Name = "ChiusuraBilancio"

@@ -66,7 +66,7 @@ Partial Class ChiusuraDebitoriCAuto
         Me.Command8.Text = "Command8"
         Me.Controls.Add(Me.Command8)
         Me.Command24.Name = "Command24"
-        Me.Command24.SetBounds(10, 723, 120, 30)
+        Me.Command24.SetBounds(10, 723, 150, 30)
         Me.Command24.Text = "Command24"
         Me.Controls.Add(Me.Command24)
         Me.ComboLingua.Name = "ComboLingua"
@@ -90,10 +90,10 @@ Partial Class ChiusuraDebitoriCAuto
         Me.Nr_Record.ReadOnly = True
         Me.Controls.Add(Me.Nr_Record)
         Me.DataCombo2.Name = "DataCombo2"
-        Me.DataCombo2.SetBounds(138, 723, 200, 21)
+        Me.DataCombo2.SetBounds(168, 723, 200, 21)
         Me.Controls.Add(Me.DataCombo2)
         Me.DcProgettoL.Name = "DcProgettoL"
-        Me.DcProgettoL.SetBounds(346, 723, 200, 21)
+        Me.DcProgettoL.SetBounds(534, 723, 200, 21)
         Me.Controls.Add(Me.DcProgettoL)
         Me.DcSedi.Name = "DcSedi"
         Me.DcSedi.SetBounds(455, 31, 289, 21)
@@ -102,7 +102,7 @@ Partial Class ChiusuraDebitoriCAuto
         Me.Label8.SetBounds(8, 120, 337, 17)
         Me.Controls.Add(Me.Label8)
         Me.Command2.Name = "Command2"
-        Me.Command2.SetBounds(554, 723, 120, 30)
+        Me.Command2.SetBounds(742, 723, 150, 30)
         Me.Command2.Text = "Command2"
         Me.Controls.Add(Me.Command2)
         Me.Data.Name = "Data"
@@ -125,14 +125,14 @@ Partial Class ChiusuraDebitoriCAuto
         Me.DataGrid1.ReadOnly = True
         Me.Controls.Add(Me.DataGrid1)
         Me.Label11.Name = "Label11"
-        Me.Label11.SetBounds(682, 723, 150, 20)
+        Me.Label11.SetBounds(10, 759, 150, 20)
         Me.Controls.Add(Me.Label11)
         Me.Label6.Name = "Label6"
         Me.Label6.SetBounds(12, 81, 193, 17)
         Me.Label6.Text = "Use P and L C/Account"
         Me.Controls.Add(Me.Label6)
         Me.Label10.Name = "Label10"
-        Me.Label10.SetBounds(840, 723, 150, 20)
+        Me.Label10.SetBounds(376, 723, 150, 20)
         Me.Controls.Add(Me.Label10)
         Me.Label9.Name = "Label9"
         Me.Label9.SetBounds(728, 61, 106, 15)
@@ -171,7 +171,7 @@ Partial Class ChiusuraDebitoriCAuto
         Me.Label21.SetBounds(-37, 0, 1305, 26)
         Me.Label21.Text = "Closing Balances by Field"
         Me.Controls.Add(Me.Label21)
-        Me.ClientSize = New System.Drawing.Size(1283, 768)
+        Me.ClientSize = New System.Drawing.Size(1283, 794)
         Me.Name = "ChiusuraDebitoriCAuto"
         Me.Text = "ChiusuraDebitoriCAuto"
         Me.ResumeLayout(False)

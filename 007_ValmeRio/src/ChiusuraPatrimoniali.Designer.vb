@@ -1,7 +1,7 @@
 Partial Class ChiusuraPatrimoniali
     Inherits System.Windows.Forms.Form
 
-    ' InitializeComponent: the controls its code uses; those ChiusuraDiffCambi also has are laid out as there, the others below.
+    ' InitializeComponent: the controls its code uses, laid out in rows.
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
         Me.TextBox1 = New System.Windows.Forms.TextBox()
@@ -49,143 +49,143 @@ Partial Class ChiusuraPatrimoniali
         Me.Label21 = New System.Windows.Forms.Label()
         Me.SuspendLayout()
         Me.TextBox1.Name = "TextBox1"
-        Me.TextBox1.SetBounds(10, 588, 120, 20)
+        Me.TextBox1.SetBounds(10, 10, 120, 20)
         Me.Controls.Add(Me.TextBox1)
         Me.Label12.Name = "Label12"
-        Me.Label12.SetBounds(138, 588, 150, 20)
+        Me.Label12.SetBounds(138, 10, 150, 20)
         Me.Controls.Add(Me.Label12)
         Me.DCSede.Name = "DCSede"
-        Me.DCSede.SetBounds(296, 588, 200, 21)
+        Me.DCSede.SetBounds(454, 10, 200, 21)
         Me.Controls.Add(Me.DCSede)
         Me.DcProgettoL.Name = "DcProgettoL"
-        Me.DcProgettoL.SetBounds(478, 31, 355, 21)
+        Me.DcProgettoL.SetBounds(168, 37, 200, 21)
         Me.Controls.Add(Me.DcProgettoL)
         Me.ComboLingua.Name = "ComboLingua"
-        Me.ComboLingua.SetBounds(0, 0, 41, 21)
+        Me.ComboLingua.SetBounds(376, 37, 200, 21)
         Me.Controls.Add(Me.ComboLingua)
         Me.Check2.Name = "Check2"
-        Me.Check2.SetBounds(504, 588, 180, 20)
+        Me.Check2.SetBounds(584, 37, 180, 20)
         Me.Check2.Text = "Check2"
         Me.Controls.Add(Me.Check2)
         Me.Command10.Name = "Command10"
-        Me.Command10.SetBounds(692, 588, 120, 30)
+        Me.Command10.SetBounds(772, 37, 150, 30)
         Me.Controls.Add(Me.Command10)
         Me.Command9.Name = "Command9"
-        Me.Command9.SetBounds(910, 78, 97, 49)
+        Me.Command9.SetBounds(10, 73, 150, 30)
         Me.Controls.Add(Me.Command9)
         Me.Command24.Name = "Command24"
-        Me.Command24.SetBounds(1013, 78, 97, 49)
+        Me.Command24.SetBounds(168, 73, 150, 30)
         Me.Command24.Text = "Command24"
         Me.Controls.Add(Me.Command24)
         Me.Command2.Name = "Command2"
-        Me.Command2.SetBounds(820, 588, 120, 30)
+        Me.Command2.SetBounds(326, 73, 150, 30)
         Me.Command2.Text = "Command2"
         Me.Controls.Add(Me.Command2)
         Me.Command7.Name = "Command7"
-        Me.Command7.SetBounds(10, 624, 120, 30)
+        Me.Command7.SetBounds(484, 73, 150, 30)
         Me.Command7.Text = "Command7"
         Me.Controls.Add(Me.Command7)
         Me.Command1.Name = "Command1"
-        Me.Command1.SetBounds(138, 624, 120, 30)
+        Me.Command1.SetBounds(642, 73, 150, 30)
         Me.Command1.Text = "Command1"
         Me.Controls.Add(Me.Command1)
         Me.Nr_RecordT.Name = "Nr_RecordT"
-        Me.Nr_RecordT.SetBounds(266, 624, 120, 20)
+        Me.Nr_RecordT.SetBounds(168, 109, 120, 20)
         Me.Controls.Add(Me.Nr_RecordT)
         Me.saldoProgetti.Name = "saldoProgetti"
-        Me.saldoProgetti.SetBounds(481, 78, 97, 20)
+        Me.saldoProgetti.SetBounds(454, 109, 120, 20)
         Me.Controls.Add(Me.saldoProgetti)
         Me.Check1.Name = "Check1"
-        Me.Check1.SetBounds(550, 56, 17, 17)
+        Me.Check1.SetBounds(582, 109, 180, 20)
         Me.Check1.Text = "Check1"
         Me.Controls.Add(Me.Check1)
         Me.Command8.Name = "Command8"
-        Me.Command8.SetBounds(1013, 31, 97, 49)
+        Me.Command8.SetBounds(770, 109, 150, 30)
         Me.Command8.Text = "Command8"
         Me.Controls.Add(Me.Command8)
         Me.Command6.Name = "Command6"
-        Me.Command6.SetBounds(394, 624, 120, 30)
+        Me.Command6.SetBounds(10, 145, 150, 30)
         Me.Command6.Text = "Command6"
         Me.Controls.Add(Me.Command6)
         Me.Command5.Name = "Command5"
-        Me.Command5.SetBounds(522, 624, 120, 30)
+        Me.Command5.SetBounds(168, 145, 150, 30)
         Me.Command5.Text = "Command5"
         Me.Controls.Add(Me.Command5)
         Me.Command3.Name = "Command3"
-        Me.Command3.SetBounds(910, 31, 97, 49)
+        Me.Command3.SetBounds(326, 145, 150, 30)
         Me.Command3.Text = "Command3"
         Me.Controls.Add(Me.Command3)
         Me.SaldoOng.Name = "SaldoOng"
-        Me.SaldoOng.SetBounds(650, 624, 120, 20)
+        Me.SaldoOng.SetBounds(642, 145, 120, 20)
         Me.Controls.Add(Me.SaldoOng)
         Me.Descrizione.Name = "Descrizione"
-        Me.Descrizione.SetBounds(87, 78, 260, 20)
+        Me.Descrizione.SetBounds(168, 181, 120, 20)
         Me.Controls.Add(Me.Descrizione)
         Me.DataReg.Name = "DataReg"
-        Me.DataReg.SetBounds(315, 32, 84, 20)
+        Me.DataReg.SetBounds(454, 181, 120, 20)
         Me.Controls.Add(Me.DataReg)
         Me.Command4.Name = "Command4"
-        Me.Command4.SetBounds(1116, 78, 97, 49)
+        Me.Command4.SetBounds(582, 181, 150, 30)
         Me.Command4.Text = "Command4"
         Me.Controls.Add(Me.Command4)
         Me.Data.Name = "Data"
-        Me.Data.SetBounds(86, 31, 84, 20)
+        Me.Data.SetBounds(168, 217, 120, 20)
         Me.Controls.Add(Me.Data)
         Me.ProgressBar1.Name = "ProgressBar1"
-        Me.ProgressBar1.SetBounds(12, 121, 892, 9)
+        Me.ProgressBar1.SetBounds(10, 270, 980, 16)
         Me.Controls.Add(Me.ProgressBar1)
         Me.DataCombo2.Name = "DataCombo2"
-        Me.DataCombo2.SetBounds(86, 54, 278, 21)
+        Me.DataCombo2.SetBounds(296, 217, 200, 21)
         Me.Controls.Add(Me.DataCombo2)
         Me.DataGrid1.Name = "DataGrid1"
-        Me.DataGrid1.SetBounds(3, 133, 1210, 445)
+        Me.DataGrid1.SetBounds(10, 292, 980, 200)
         Me.DataGrid1.AllowUserToAddRows = False
         Me.DataGrid1.AllowUserToDeleteRows = False
         Me.DataGrid1.ReadOnly = True
         Me.Controls.Add(Me.DataGrid1)
         Me.DataGrid2.Name = "DataGrid2"
-        Me.DataGrid2.SetBounds(10, 660, 980, 200)
+        Me.DataGrid2.SetBounds(10, 498, 980, 200)
         Me.DataGrid2.AllowUserToAddRows = False
         Me.DataGrid2.AllowUserToDeleteRows = False
         Me.DataGrid2.ReadOnly = True
         Me.Controls.Add(Me.DataGrid2)
         Me.Label6.Name = "Label6"
-        Me.Label6.SetBounds(389, 56, 161, 17)
+        Me.Label6.SetBounds(504, 217, 150, 20)
         Me.Controls.Add(Me.Label6)
         Me.Label8.Name = "Label8"
-        Me.Label8.SetBounds(12, 101, 352, 17)
+        Me.Label8.SetBounds(296, 10, 150, 20)
         Me.Controls.Add(Me.Label8)
         Me.Label18.Name = "Label18"
-        Me.Label18.SetBounds(10, 866, 150, 20)
+        Me.Label18.SetBounds(662, 217, 150, 20)
         Me.Controls.Add(Me.Label18)
         Me.Label5.Name = "Label5"
-        Me.Label5.SetBounds(0, 58, 81, 18)
+        Me.Label5.SetBounds(10, 37, 150, 20)
         Me.Controls.Add(Me.Label5)
         Me.Label4.Name = "Label4"
-        Me.Label4.SetBounds(389, 80, 97, 17)
+        Me.Label4.SetBounds(484, 145, 150, 20)
         Me.Controls.Add(Me.Label4)
         Me.Label3.Name = "Label3"
-        Me.Label3.SetBounds(567, 56, 129, 17)
+        Me.Label3.SetBounds(296, 109, 150, 20)
         Me.Controls.Add(Me.Label3)
         Me.Label2.Name = "Label2"
-        Me.Label2.SetBounds(0, 78, 92, 21)
+        Me.Label2.SetBounds(10, 181, 150, 20)
         Me.Controls.Add(Me.Label2)
         Me.Label1.Name = "Label1"
-        Me.Label1.SetBounds(174, 35, 135, 17)
+        Me.Label1.SetBounds(10, 217, 150, 20)
         Me.Controls.Add(Me.Label1)
         Me.Label7.Name = "Label7"
-        Me.Label7.SetBounds(0, 34, 41, 17)
+        Me.Label7.SetBounds(296, 181, 150, 20)
         Me.Controls.Add(Me.Label7)
         Me.Label9.Name = "Label9"
-        Me.Label9.SetBounds(593, 80, 137, 17)
+        Me.Label9.SetBounds(10, 109, 150, 20)
         Me.Controls.Add(Me.Label9)
         Me.Label10.Name = "Label10"
-        Me.Label10.SetBounds(405, 32, 67, 19)
+        Me.Label10.SetBounds(820, 217, 150, 20)
         Me.Controls.Add(Me.Label10)
         Me.Label21.Name = "Label21"
-        Me.Label21.SetBounds(-47, 0, 1319, 29)
+        Me.Label21.SetBounds(10, 244, 150, 20)
         Me.Controls.Add(Me.Label21)
-        Me.ClientSize = New System.Drawing.Size(1287, 901)
+        Me.ClientSize = New System.Drawing.Size(1005, 713)
         Me.Name = "ChiusuraPatrimoniali"
         Me.Text = "ChiusuraPatrimoniali"
         Me.ResumeLayout(False)

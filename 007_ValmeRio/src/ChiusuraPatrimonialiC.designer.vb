@@ -15,7 +15,7 @@ Partial Class ChiusuraPatrimonialiC
     Public WithEvents Label10 As Label
     Public WithEvents Label21 As Label
 
-    ' InitializeComponent: the controls its code uses; those ChiusuraPatrimonialiSedeAuto also has are laid out as there, the others below.
+    ' InitializeComponent: the controls its code uses, laid out in rows.
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
         Me.DCSede = New System.Windows.Forms.ComboBox()
@@ -62,133 +62,131 @@ Partial Class ChiusuraPatrimonialiC
         Me.DcProgettoL = New System.Windows.Forms.ComboBox()
         Me.SuspendLayout()
         Me.DCSede.Name = "DCSede"
-        Me.DCSede.SetBounds(10, 723, 200, 21)
+        Me.DCSede.SetBounds(168, 10, 200, 21)
         Me.Controls.Add(Me.DCSede)
         Me.Label8.Name = "Label8"
-        Me.Label8.SetBounds(8, 120, 337, 17)
+        Me.Label8.SetBounds(376, 10, 150, 20)
         Me.Controls.Add(Me.Label8)
         Me.Label6.Name = "Label6"
-        Me.Label6.SetBounds(12, 81, 193, 17)
+        Me.Label6.SetBounds(10, 10, 150, 20)
         Me.Controls.Add(Me.Label6)
         Me.Label18.Name = "Label18"
-        Me.Label18.SetBounds(470, 58, 129, 17)
-        Me.Label18.Visible = False
+        Me.Label18.SetBounds(534, 10, 150, 20)
         Me.Controls.Add(Me.Label18)
         Me.Label5.Name = "Label5"
-        Me.Label5.SetBounds(383, 34, 66, 15)
+        Me.Label5.SetBounds(692, 10, 150, 20)
         Me.Controls.Add(Me.Label5)
         Me.Label4.Name = "Label4"
-        Me.Label4.SetBounds(528, 82, 97, 15)
+        Me.Label4.SetBounds(10, 37, 150, 20)
         Me.Controls.Add(Me.Label4)
         Me.Label3.Name = "Label3"
-        Me.Label3.SetBounds(343, 82, 89, 15)
+        Me.Label3.SetBounds(168, 145, 150, 20)
         Me.Controls.Add(Me.Label3)
         Me.Label2.Name = "Label2"
-        Me.Label2.SetBounds(12, 59, 89, 15)
+        Me.Label2.SetBounds(454, 145, 150, 20)
         Me.Controls.Add(Me.Label2)
         Me.Label1.Name = "Label1"
-        Me.Label1.SetBounds(161, 34, 137, 15)
+        Me.Label1.SetBounds(10, 181, 150, 20)
         Me.Controls.Add(Me.Label1)
         Me.Label7.Name = "Label7"
-        Me.Label7.SetBounds(12, 34, 41, 15)
+        Me.Label7.SetBounds(454, 181, 150, 20)
         Me.Controls.Add(Me.Label7)
         Me.Label9.Name = "Label9"
-        Me.Label9.SetBounds(728, 61, 106, 15)
+        Me.Label9.SetBounds(484, 73, 150, 20)
         Me.Controls.Add(Me.Label9)
         Me.Label10.Name = "Label10"
-        Me.Label10.SetBounds(218, 723, 150, 20)
+        Me.Label10.SetBounds(10, 109, 150, 20)
         Me.Controls.Add(Me.Label10)
         Me.Label21.Name = "Label21"
-        Me.Label21.SetBounds(-37, 0, 1305, 26)
+        Me.Label21.SetBounds(168, 37, 150, 20)
         Me.Controls.Add(Me.Label21)
         Me.ComboLingua.Name = "ComboLingua"
-        Me.ComboLingua.SetBounds(0, 0, 41, 21)
+        Me.ComboLingua.SetBounds(326, 37, 200, 21)
         Me.Controls.Add(Me.ComboLingua)
         Me.Check2.Name = "Check2"
-        Me.Check2.SetBounds(202, 81, 17, 17)
+        Me.Check2.SetBounds(534, 37, 180, 20)
         Me.Check2.Text = "Check2"
         Me.Controls.Add(Me.Check2)
         Me.Command24.Name = "Command24"
-        Me.Command24.SetBounds(376, 723, 120, 30)
+        Me.Command24.SetBounds(722, 37, 150, 30)
         Me.Command24.Text = "Command24"
         Me.Controls.Add(Me.Command24)
         Me.Command7.Name = "Command7"
-        Me.Command7.SetBounds(504, 723, 120, 30)
+        Me.Command7.SetBounds(10, 73, 150, 30)
         Me.Command7.Text = "Command7"
         Me.Controls.Add(Me.Command7)
         Me.Command2.Name = "Command2"
-        Me.Command2.SetBounds(632, 723, 120, 30)
+        Me.Command2.SetBounds(168, 73, 150, 30)
         Me.Command2.Text = "Command2"
         Me.Controls.Add(Me.Command2)
         Me.Command1.Name = "Command1"
-        Me.Command1.SetBounds(760, 723, 120, 30)
+        Me.Command1.SetBounds(326, 73, 150, 30)
         Me.Command1.Text = "Command1"
         Me.Controls.Add(Me.Command1)
         Me.Nr_Record.Name = "Nr_Record"
-        Me.Nr_Record.SetBounds(744, 79, 73, 20)
+        Me.Nr_Record.SetBounds(642, 73, 120, 20)
         Me.Controls.Add(Me.Nr_Record)
         Me.saldoProgetti.Name = "saldoProgetti"
-        Me.saldoProgetti.SetBounds(625, 79, 97, 20)
+        Me.saldoProgetti.SetBounds(168, 109, 120, 20)
         Me.Controls.Add(Me.saldoProgetti)
         Me.Check1.Name = "Check1"
-        Me.Check1.SetBounds(582, 58, 17, 17)
+        Me.Check1.SetBounds(296, 109, 180, 20)
         Me.Check1.Text = "Check1"
-        Me.Check1.Visible = False
         Me.Controls.Add(Me.Check1)
         Me.Command8.Name = "Command8"
-        Me.Command8.SetBounds(1034, 48, 97, 49)
+        Me.Command8.SetBounds(484, 109, 150, 30)
         Me.Command8.Text = "Command8"
         Me.Controls.Add(Me.Command8)
         Me.Command6.Name = "Command6"
-        Me.Command6.SetBounds(10, 759, 120, 30)
+        Me.Command6.SetBounds(642, 109, 150, 30)
         Me.Command6.Text = "Command6"
         Me.Controls.Add(Me.Command6)
         Me.Command5.Name = "Command5"
-        Me.Command5.SetBounds(138, 759, 120, 30)
+        Me.Command5.SetBounds(800, 109, 150, 30)
         Me.Command5.Text = "Command5"
         Me.Controls.Add(Me.Command5)
         Me.Command3.Name = "Command3"
-        Me.Command3.SetBounds(937, 48, 97, 49)
+        Me.Command3.SetBounds(10, 145, 150, 30)
         Me.Command3.Text = "Command3"
         Me.Controls.Add(Me.Command3)
         Me.SaldoOng.Name = "SaldoOng"
-        Me.SaldoOng.SetBounds(432, 79, 97, 20)
+        Me.SaldoOng.SetBounds(326, 145, 120, 20)
         Me.Controls.Add(Me.SaldoOng)
         Me.Descrizione.Name = "Descrizione"
-        Me.Descrizione.SetBounds(99, 56, 365, 20)
+        Me.Descrizione.SetBounds(612, 145, 120, 20)
         Me.Controls.Add(Me.Descrizione)
         Me.DataReg.Name = "DataReg"
-        Me.DataReg.SetBounds(294, 31, 75, 20)
+        Me.DataReg.SetBounds(168, 181, 120, 20)
         Me.Controls.Add(Me.DataReg)
         Me.Command4.Name = "Command4"
-        Me.Command4.SetBounds(1131, 48, 97, 49)
+        Me.Command4.SetBounds(296, 181, 150, 30)
         Me.Command4.Text = "Command4"
         Me.Controls.Add(Me.Command4)
         Me.Data.Name = "Data"
-        Me.Data.SetBounds(80, 31, 75, 20)
+        Me.Data.SetBounds(612, 181, 120, 20)
         Me.Controls.Add(Me.Data)
         Me.ProgressBar1.Name = "ProgressBar1"
-        Me.ProgressBar1.SetBounds(9, 104, 1214, 9)
+        Me.ProgressBar1.SetBounds(10, 244, 980, 16)
         Me.Controls.Add(Me.ProgressBar1)
         Me.DataCombo2.Name = "DataCombo2"
-        Me.DataCombo2.SetBounds(266, 759, 200, 21)
+        Me.DataCombo2.SetBounds(740, 181, 200, 21)
         Me.Controls.Add(Me.DataCombo2)
         Me.DataGrid1.Name = "DataGrid1"
-        Me.DataGrid1.SetBounds(6, 120, 1222, 593)
+        Me.DataGrid1.SetBounds(10, 266, 980, 200)
         Me.DataGrid1.AllowUserToAddRows = False
         Me.DataGrid1.AllowUserToDeleteRows = False
         Me.DataGrid1.ReadOnly = True
         Me.Controls.Add(Me.DataGrid1)
         Me.DataGrid2.Name = "DataGrid2"
-        Me.DataGrid2.SetBounds(10, 795, 980, 200)
+        Me.DataGrid2.SetBounds(10, 472, 980, 200)
         Me.DataGrid2.AllowUserToAddRows = False
         Me.DataGrid2.AllowUserToDeleteRows = False
         Me.DataGrid2.ReadOnly = True
         Me.Controls.Add(Me.DataGrid2)
         Me.DcProgettoL.Name = "DcProgettoL"
-        Me.DcProgettoL.SetBounds(10, 1001, 200, 21)
+        Me.DcProgettoL.SetBounds(10, 217, 200, 21)
         Me.Controls.Add(Me.DcProgettoL)
-        Me.ClientSize = New System.Drawing.Size(1283, 1037)
+        Me.ClientSize = New System.Drawing.Size(1005, 687)
         Me.Name = "ChiusuraPatrimonialiC"
         Me.Text = "ChiusuraPatrimonialiC"
         Me.ResumeLayout(False)

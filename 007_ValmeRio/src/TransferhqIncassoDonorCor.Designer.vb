@@ -99,7 +99,7 @@ Partial Class TransferhqIncassoDonorCor
         Me.Label4.Text = "Record no."
         Me.Controls.Add(Me.Label4)
         Me.Label20.Name = "Label20"
-        Me.Label20.SetBounds(168, 404, 150, 20)
+        Me.Label20.SetBounds(296, 404, 150, 20)
         Me.Controls.Add(Me.Label20)
         Me.Label11.Name = "Label11"
         Me.Label11.SetBounds(9, 375, 113, 15)
@@ -117,7 +117,7 @@ Partial Class TransferhqIncassoDonorCor
         Me.NumerotransazioneIncasso.ReadOnly = true
         Me.Controls.Add(Me.NumerotransazioneIncasso)
         Me.Combo4.Name = "Combo4"
-        Me.Combo4.SetBounds(326, 404, 120, 20)
+        Me.Combo4.SetBounds(168, 404, 120, 20)
         Me.Controls.Add(Me.Combo4)
         Me.Combo7.Name = "Combo7"
         Me.Combo7.SetBounds(175, 17, 388, 20)

@@ -14,7 +14,7 @@ Partial Class TransferhqToHq
 
     Private components As System.ComponentModel.IContainer
 
-    ' InitializeComponent: the controls its code uses; those TransfersHQCambiaValutaIE also has are laid out as there, the others below.
+    ' InitializeComponent: the controls its code uses, laid out in rows.
     Public WithEvents Command4 As System.Windows.Forms.Button
 
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
@@ -63,138 +63,129 @@ Partial Class TransferhqToHq
         Me.Command4 = New System.Windows.Forms.Button()
         Me.SuspendLayout()
         Me.Command1.Name = "Command1"
-        Me.Command1.SetBounds(434, 478, 137, 57)
+        Me.Command1.SetBounds(10, 10, 150, 30)
         Me.Command1.Text = "Command1"
         Me.Controls.Add(Me.Command1)
         Me.DCBanca1.Name = "DCBanca1"
-        Me.DCBanca1.SetBounds(95, 157, 627, 21)
+        Me.DCBanca1.SetBounds(168, 10, 200, 21)
         Me.Controls.Add(Me.DCBanca1)
         Me.DcSpese.Name = "DcSpese"
-        Me.DcSpese.SetBounds(131, 393, 369, 21)
+        Me.DcSpese.SetBounds(534, 10, 200, 21)
         Me.Controls.Add(Me.DcSpese)
         Me.IdDataBilancio.Name = "IdDataBilancio"
-        Me.IdDataBilancio.SetBounds(10, 553, 120, 20)
+        Me.IdDataBilancio.SetBounds(168, 46, 120, 20)
         Me.Controls.Add(Me.IdDataBilancio)
         Me.ComboSedeAmm.Name = "ComboSedeAmm"
-        Me.ComboSedeAmm.SetBounds(57, 120, 217, 21)
+        Me.ComboSedeAmm.SetBounds(296, 46, 200, 21)
         Me.Controls.Add(Me.ComboSedeAmm)
         Me.ComboSede.Name = "ComboSede"
-        Me.ComboSede.SetBounds(57, 79, 217, 21)
+        Me.ComboSede.SetBounds(662, 46, 200, 21)
         Me.Controls.Add(Me.ComboSede)
         Me.DcProgetto.Name = "DcProgetto"
-        Me.DcProgetto.SetBounds(321, 45, 401, 21)
+        Me.DcProgetto.SetBounds(168, 73, 200, 21)
         Me.Controls.Add(Me.DcProgetto)
         Me.NetTransferred.Name = "NetTransferred"
-        Me.NetTransferred.SetBounds(173, 48, 89, 20)
-        Me.Frame5.Controls.Add(Me.NetTransferred)
+        Me.NetTransferred.SetBounds(534, 73, 120, 20)
+        Me.Controls.Add(Me.NetTransferred)
         Me.Bankcharges.Name = "Bankcharges"
-        Me.Bankcharges.SetBounds(407, 341, 97, 20)
+        Me.Bankcharges.SetBounds(820, 73, 120, 20)
         Me.Controls.Add(Me.Bankcharges)
         Me.grossbirr.Name = "grossbirr"
-        Me.grossbirr.SetBounds(132, 341, 97, 20)
+        Me.grossbirr.SetBounds(168, 100, 120, 20)
         Me.Controls.Add(Me.grossbirr)
         Me.ExchangeRate.Name = "ExchangeRate"
-        Me.ExchangeRate.SetBounds(262, 48, 81, 20)
-        Me.Frame5.Controls.Add(Me.ExchangeRate)
+        Me.ExchangeRate.SetBounds(454, 100, 120, 20)
+        Me.Controls.Add(Me.ExchangeRate)
         Me.received.Name = "received"
-        Me.received.SetBounds(504, 341, 97, 20)
+        Me.received.SetBounds(740, 100, 120, 20)
         Me.Controls.Add(Me.received)
         Me.DataCombo3.Name = "DataCombo3"
-        Me.DataCombo3.SetBounds(138, 553, 200, 21)
+        Me.DataCombo3.SetBounds(10, 126, 200, 21)
         Me.Controls.Add(Me.DataCombo3)
         Me.Numerotransazione.Name = "Numerotransazione"
-        Me.Numerotransazione.SetBounds(346, 553, 120, 20)
+        Me.Numerotransazione.SetBounds(376, 126, 120, 20)
         Me.Controls.Add(Me.Numerotransazione)
         Me.Check3.Name = "Check3"
-        Me.Check3.SetBounds(474, 553, 180, 20)
+        Me.Check3.SetBounds(504, 126, 180, 20)
         Me.Check3.Text = "Check3"
         Me.Controls.Add(Me.Check3)
         Me.Description.Name = "Description"
-        Me.Description.SetBounds(662, 553, 120, 20)
+        Me.Description.SetBounds(850, 126, 120, 20)
         Me.Controls.Add(Me.Description)
         Me.DataCombo2.Name = "DataCombo2"
-        Me.DataCombo2.SetBounds(59, 341, 73, 21)
+        Me.DataCombo2.SetBounds(10, 153, 200, 21)
         Me.Controls.Add(Me.DataCombo2)
         Me.DcTransfer.Name = "DcTransfer"
-        Me.DcTransfer.SetBounds(790, 553, 200, 21)
+        Me.DcTransfer.SetBounds(376, 153, 200, 21)
         Me.Controls.Add(Me.DcTransfer)
         Me.Iddate.Name = "Iddate"
-        Me.Iddate.SetBounds(57, 45, 73, 20)
+        Me.Iddate.SetBounds(742, 153, 120, 20)
         Me.Controls.Add(Me.Iddate)
         Me.ComboLingua.Name = "ComboLingua"
-        Me.ComboLingua.SetBounds(0, 2, 41, 21)
+        Me.ComboLingua.SetBounds(10, 180, 200, 21)
         Me.Controls.Add(Me.ComboLingua)
         Me.Label3.Name = "Label3"
-        Me.Label3.SetBounds(11, 287, 113, 15)
+        Me.Label3.SetBounds(692, 126, 150, 20)
         Me.Controls.Add(Me.Label3)
         Me.Label13.Name = "Label13"
-        Me.Label13.SetBounds(2, 212, 87, 15)
-        Me.Label13.Visible = False
+        Me.Label13.SetBounds(10, 73, 150, 20)
         Me.Controls.Add(Me.Label13)
         Me.Label9.Name = "Label9"
-        Me.Label9.SetBounds(343, 8, 89, 37)
-        Me.Frame5.Controls.Add(Me.Label9)
+        Me.Label9.SetBounds(218, 180, 150, 20)
+        Me.Controls.Add(Me.Label9)
         Me.Label20.Name = "Label20"
-        Me.Label20.SetBounds(132, 322, 97, 17)
+        Me.Label20.SetBounds(218, 153, 150, 20)
         Me.Controls.Add(Me.Label20)
         Me.Label12.Name = "Label12"
-        Me.Label12.SetBounds(262, 8, 81, 37)
-        Me.Frame5.Controls.Add(Me.Label12)
+        Me.Label12.SetBounds(662, 73, 150, 20)
+        Me.Controls.Add(Me.Label12)
         Me.Label15.Name = "Label15"
-        Me.Label15.SetBounds(10, 580, 150, 20)
+        Me.Label15.SetBounds(584, 153, 150, 20)
         Me.Controls.Add(Me.Label15)
         Me.Label14.Name = "Label14"
-        Me.Label14.SetBounds(2, 160, 87, 15)
+        Me.Label14.SetBounds(376, 180, 150, 20)
         Me.Controls.Add(Me.Label14)
         Me.Label22.Name = "Label22"
-        Me.Label22.SetBounds(1, 82, 57, 15)
+        Me.Label22.SetBounds(504, 46, 150, 20)
         Me.Controls.Add(Me.Label22)
         Me.Label2.Name = "Label2"
-        Me.Label2.SetBounds(254, 48, 66, 15)
+        Me.Label2.SetBounds(534, 180, 150, 20)
         Me.Controls.Add(Me.Label2)
         Me.Label1.Name = "Label1"
-        Me.Label1.SetBounds(1, 48, 57, 15)
+        Me.Label1.SetBounds(10, 46, 150, 20)
         Me.Controls.Add(Me.Label1)
         Me.Label7.Name = "Label7"
-        Me.Label7.SetBounds(133, 48, 95, 15)
+        Me.Label7.SetBounds(376, 73, 150, 20)
         Me.Controls.Add(Me.Label7)
         Me.Label19.Name = "Label19"
-        Me.Label19.SetBounds(601, 322, 89, 17)
+        Me.Label19.SetBounds(296, 100, 150, 20)
         Me.Controls.Add(Me.Label19)
         Me.Label8.Name = "Label8"
-        Me.Label8.SetBounds(173, 8, 89, 37)
-        Me.Frame5.Controls.Add(Me.Label8)
+        Me.Label8.SetBounds(10, 100, 150, 20)
+        Me.Controls.Add(Me.Label8)
         Me.Label6.Name = "Label6"
-        Me.Label6.SetBounds(76, 8, 97, 37)
-        Me.Frame5.Controls.Add(Me.Label6)
+        Me.Label6.SetBounds(376, 10, 150, 20)
+        Me.Controls.Add(Me.Label6)
         Me.Label4.Name = "Label4"
-        Me.Label4.SetBounds(11, 28, 65, 17)
-        Me.Frame5.Controls.Add(Me.Label4)
+        Me.Label4.SetBounds(692, 180, 150, 20)
+        Me.Controls.Add(Me.Label4)
         Me.Label18.Name = "Label18"
-        Me.Label18.SetBounds(407, 311, 97, 28)
+        Me.Label18.SetBounds(10, 207, 150, 20)
         Me.Controls.Add(Me.Label18)
         Me.Label11.Name = "Label11"
-        Me.Label11.SetBounds(355, 287, 57, 15)
+        Me.Label11.SetBounds(218, 126, 150, 20)
         Me.Controls.Add(Me.Label11)
         Me.Label10.Name = "Label10"
-        Me.Label10.SetBounds(1, 123, 57, 15)
+        Me.Label10.SetBounds(582, 100, 150, 20)
         Me.Controls.Add(Me.Label10)
         Me.Label21.Name = "Label21"
-        Me.Label21.SetBounds(-64, 0, 853, 30)
+        Me.Label21.SetBounds(168, 207, 150, 20)
         Me.Controls.Add(Me.Label21)
         Me.Command4.Name = "Command4"
-        Me.Command4.SetBounds(578, 478, 137, 57)
+        Me.Command4.SetBounds(326, 207, 150, 30)
         Me.Command4.Text = "Command4"
         Me.Controls.Add(Me.Command4)
-        Me.Frame5.Name = "Frame5"
-        Me.Frame5.SetBounds(282, 71, 440, 80)
-        Me.Frame5.Text = "Frame5"
-        Me.Controls.Add(Me.Frame5)
-        Me.Frame4.Name = "Frame4"
-        Me.Frame4.SetBounds(2, 462, 721, 81)
-        Me.Frame4.Text = "Frame4"
-        Me.Controls.Add(Me.Frame4)
-        Me.ClientSize = New System.Drawing.Size(1005, 615)
+        Me.ClientSize = New System.Drawing.Size(985, 252)
         Me.Name = "TransferhqToHq"
         Me.Text = "TransferhqToHq"
         Me.ResumeLayout(False)

@@ -73,7 +73,7 @@ Partial Class Transferhq_IE
 	Private C_SedeDestino As Double
 	Private Valore As String
 
-    ' InitializeComponent: the controls its code uses; those TransfersHQCompensazioni also has are laid out as there, the others below.
+    ' InitializeComponent: the controls its code uses, laid out in rows.
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
         Me.IdDataBilancio = New System.Windows.Forms.TextBox()
@@ -135,182 +135,169 @@ Partial Class Transferhq_IE
         Me.Frame5 = New System.Windows.Forms.GroupBox()
         Me.SuspendLayout()
         Me.IdDataBilancio.Name = "IdDataBilancio"
-        Me.IdDataBilancio.SetBounds(10, 568, 120, 20)
+        Me.IdDataBilancio.SetBounds(168, 10, 120, 20)
         Me.Controls.Add(Me.IdDataBilancio)
         Me.Iddate.Name = "Iddate"
-        Me.Iddate.SetBounds(57, 46, 73, 20)
+        Me.Iddate.SetBounds(454, 10, 120, 20)
         Me.Controls.Add(Me.Iddate)
         Me.ComboSedeAmm.Name = "ComboSedeAmm"
-        Me.ComboSedeAmm.SetBounds(57, 120, 217, 21)
+        Me.ComboSedeAmm.SetBounds(740, 10, 200, 21)
         Me.Controls.Add(Me.ComboSedeAmm)
         Me.ComboSede.Name = "ComboSede"
-        Me.ComboSede.SetBounds(57, 79, 217, 21)
+        Me.ComboSede.SetBounds(168, 37, 200, 21)
         Me.Controls.Add(Me.ComboSede)
         Me.DcProgetto.Name = "DcProgetto"
-        Me.DcProgetto.SetBounds(321, 46, 401, 21)
+        Me.DcProgetto.SetBounds(534, 37, 200, 21)
         Me.Controls.Add(Me.DcProgetto)
         Me.Label24.Name = "Label24"
-        Me.Label24.SetBounds(12, 407, 113, 15)
+        Me.Label24.SetBounds(10, 37, 150, 20)
         Me.Controls.Add(Me.Label24)
         Me.Label9.Name = "Label9"
-        Me.Label9.SetBounds(343, 8, 89, 37)
-        Me.Frame5.Controls.Add(Me.Label9)
+        Me.Label9.SetBounds(10, 10, 150, 20)
+        Me.Controls.Add(Me.Label9)
         Me.Label22.Name = "Label22"
-        Me.Label22.SetBounds(1, 82, 57, 15)
+        Me.Label22.SetBounds(582, 10, 150, 20)
         Me.Controls.Add(Me.Label22)
         Me.Label2.Name = "Label2"
-        Me.Label2.SetBounds(254, 49, 66, 15)
+        Me.Label2.SetBounds(376, 37, 150, 20)
         Me.Controls.Add(Me.Label2)
         Me.Label1.Name = "Label1"
-        Me.Label1.SetBounds(1, 49, 57, 15)
+        Me.Label1.SetBounds(296, 10, 150, 20)
         Me.Controls.Add(Me.Label1)
         Me.CambiatiInforEuro.Name = "CambiatiInforEuro"
-        Me.CambiatiInforEuro.SetBounds(230, 353, 89, 20)
+        Me.CambiatiInforEuro.SetBounds(742, 37, 120, 20)
         Me.Controls.Add(Me.CambiatiInforEuro)
         Me.DiffCambioCambiati.Name = "DiffCambioCambiati"
-        Me.DiffCambioCambiati.SetBounds(319, 353, 89, 20)
+        Me.DiffCambioCambiati.SetBounds(168, 64, 120, 20)
         Me.Controls.Add(Me.DiffCambioCambiati)
         Me.Check1.Name = "Check1"
-        Me.Check1.SetBounds(231, 48, 17, 17)
+        Me.Check1.SetBounds(296, 64, 180, 20)
         Me.Check1.Text = "Check1"
         Me.Controls.Add(Me.Check1)
         Me.NetTransferred.Name = "NetTransferred"
-        Me.NetTransferred.SetBounds(170, 48, 89, 20)
-        Me.Frame5.Controls.Add(Me.NetTransferred)
+        Me.NetTransferred.SetBounds(484, 64, 120, 20)
+        Me.Controls.Add(Me.NetTransferred)
         Me.Bankcharges.Name = "Bankcharges"
-        Me.Bankcharges.SetBounds(408, 353, 97, 20)
+        Me.Bankcharges.SetBounds(770, 64, 120, 20)
         Me.Controls.Add(Me.Bankcharges)
         Me.grossbirr.Name = "grossbirr"
-        Me.grossbirr.SetBounds(133, 353, 97, 20)
+        Me.grossbirr.SetBounds(10, 90, 120, 20)
         Me.Controls.Add(Me.grossbirr)
         Me.ExchangeRate.Name = "ExchangeRate"
-        Me.ExchangeRate.SetBounds(262, 48, 81, 20)
-        Me.Frame5.Controls.Add(Me.ExchangeRate)
+        Me.ExchangeRate.SetBounds(296, 90, 120, 20)
+        Me.Controls.Add(Me.ExchangeRate)
         Me.received.Name = "received"
-        Me.received.SetBounds(505, 353, 97, 20)
+        Me.received.SetBounds(582, 90, 120, 20)
         Me.Controls.Add(Me.received)
         Me.DataCombo3.Name = "DataCombo3"
-        Me.DataCombo3.SetBounds(346, 568, 200, 21)
+        Me.DataCombo3.SetBounds(710, 90, 200, 21)
         Me.Controls.Add(Me.DataCombo3)
         Me.Label31.Name = "Label31"
-        Me.Label31.SetBounds(319, 333, 89, 17)
+        Me.Label31.SetBounds(138, 90, 150, 20)
         Me.Controls.Add(Me.Label31)
         Me.Label32.Name = "Label32"
-        Me.Label32.SetBounds(238, 333, 81, 17)
+        Me.Label32.SetBounds(10, 117, 150, 20)
         Me.Controls.Add(Me.Label32)
         Me.Label3.Name = "Label3"
-        Me.Label3.SetBounds(12, 298, 113, 15)
+        Me.Label3.SetBounds(168, 117, 150, 20)
         Me.Controls.Add(Me.Label3)
         Me.Label7.Name = "Label7"
-        Me.Label7.SetBounds(133, 49, 95, 15)
+        Me.Label7.SetBounds(326, 117, 150, 20)
         Me.Controls.Add(Me.Label7)
         Me.Label19.Name = "Label19"
-        Me.Label19.SetBounds(602, 333, 89, 17)
+        Me.Label19.SetBounds(484, 117, 150, 20)
         Me.Controls.Add(Me.Label19)
         Me.Label8.Name = "Label8"
-        Me.Label8.SetBounds(170, 8, 89, 37)
-        Me.Frame5.Controls.Add(Me.Label8)
+        Me.Label8.SetBounds(424, 90, 150, 20)
+        Me.Controls.Add(Me.Label8)
         Me.Label6.Name = "Label6"
-        Me.Label6.SetBounds(73, 8, 97, 37)
-        Me.Frame5.Controls.Add(Me.Label6)
+        Me.Label6.SetBounds(612, 64, 150, 20)
+        Me.Controls.Add(Me.Label6)
         Me.Label4.Name = "Label4"
-        Me.Label4.SetBounds(8, 28, 68, 17)
-        Me.Frame5.Controls.Add(Me.Label4)
+        Me.Label4.SetBounds(642, 117, 150, 20)
+        Me.Controls.Add(Me.Label4)
         Me.Label18.Name = "Label18"
-        Me.Label18.SetBounds(408, 333, 97, 17)
+        Me.Label18.SetBounds(800, 117, 150, 20)
         Me.Controls.Add(Me.Label18)
         Me.Numerotransazione.Name = "Numerotransazione"
-        Me.Numerotransazione.SetBounds(554, 568, 120, 20)
+        Me.Numerotransazione.SetBounds(10, 143, 120, 20)
         Me.Controls.Add(Me.Numerotransazione)
         Me.Command4.Name = "Command4"
-        Me.Command4.SetBounds(578, 493, 137, 57)
+        Me.Command4.SetBounds(138, 143, 150, 30)
         Me.Command4.Text = "Command4"
         Me.Controls.Add(Me.Command4)
         Me.Label10.Name = "Label10"
-        Me.Label10.SetBounds(1, 123, 57, 15)
+        Me.Label10.SetBounds(10, 64, 150, 20)
         Me.Controls.Add(Me.Label10)
         Me.Label11.Name = "Label11"
-        Me.Label11.SetBounds(356, 298, 57, 15)
+        Me.Label11.SetBounds(296, 143, 150, 20)
         Me.Controls.Add(Me.Label11)
         Me.Label21.Name = "Label21"
-        Me.Label21.SetBounds(-64, 0, 853, 30)
+        Me.Label21.SetBounds(138, 179, 150, 20)
         Me.Controls.Add(Me.Label21)
         Me.ComboLingua.Name = "ComboLingua"
-        Me.ComboLingua.SetBounds(0, 2, 41, 21)
+        Me.ComboLingua.SetBounds(454, 143, 200, 21)
         Me.Controls.Add(Me.ComboLingua)
         Me.Check3.Name = "Check3"
-        Me.Check3.SetBounds(682, 568, 180, 20)
+        Me.Check3.SetBounds(662, 143, 180, 20)
         Me.Check3.Text = "Check3"
         Me.Controls.Add(Me.Check3)
         Me.V_sede.Name = "V_sede"
-        Me.V_sede.SetBounds(870, 568, 120, 20)
+        Me.V_sede.SetBounds(850, 143, 120, 20)
         Me.Controls.Add(Me.V_sede)
         Me.v_progetto.Name = "v_progetto"
-        Me.v_progetto.SetBounds(10, 634, 120, 20)
+        Me.v_progetto.SetBounds(10, 179, 120, 20)
         Me.Controls.Add(Me.v_progetto)
         Me.v_Valuta.Name = "v_Valuta"
-        Me.v_Valuta.SetBounds(138, 634, 120, 20)
+        Me.v_Valuta.SetBounds(296, 179, 120, 20)
         Me.Controls.Add(Me.v_Valuta)
         Me.Command1.Name = "Command1"
-        Me.Command1.SetBounds(434, 493, 137, 57)
+        Me.Command1.SetBounds(424, 179, 150, 30)
         Me.Command1.Text = "Command1"
         Me.Controls.Add(Me.Command1)
         Me.Command2.Name = "Command2"
-        Me.Command2.SetBounds(266, 634, 120, 30)
+        Me.Command2.SetBounds(582, 179, 150, 30)
         Me.Controls.Add(Me.Command2)
         Me.Description.Name = "Description"
-        Me.Description.SetBounds(394, 634, 120, 20)
+        Me.Description.SetBounds(168, 215, 120, 20)
         Me.Controls.Add(Me.Description)
         Me.Combo7.Name = "Combo7"
-        Me.Combo7.SetBounds(90, 209, 486, 21)
+        Me.Combo7.SetBounds(296, 215, 120, 20)
         Me.Controls.Add(Me.Combo7)
         Me.Combo4.Name = "Combo4"
-        Me.Combo4.SetBounds(411, 182, 312, 21)
-        Me.Combo4.Visible = False
+        Me.Combo4.SetBounds(424, 215, 120, 20)
         Me.Controls.Add(Me.Combo4)
         Me.DCDestin.Name = "DCDestin"
-        Me.DCDestin.SetBounds(522, 634, 200, 21)
+        Me.DCDestin.SetBounds(710, 215, 200, 21)
         Me.Controls.Add(Me.DCDestin)
         Me.DCBanca1.Name = "DCBanca1"
-        Me.DCBanca1.SetBounds(90, 157, 632, 21)
+        Me.DCBanca1.SetBounds(168, 242, 200, 21)
         Me.Controls.Add(Me.DCBanca1)
         Me.DcDCambio.Name = "DcDCambio"
-        Me.DcDCambio.SetBounds(132, 428, 369, 21)
+        Me.DcDCambio.SetBounds(534, 242, 200, 21)
         Me.Controls.Add(Me.DcDCambio)
         Me.DcSpese.Name = "DcSpese"
-        Me.DcSpese.SetBounds(132, 404, 369, 21)
+        Me.DcSpese.SetBounds(168, 269, 200, 21)
         Me.Controls.Add(Me.DcSpese)
         Me.Label5.Name = "Label5"
-        Me.Label5.SetBounds(2, 185, 88, 15)
+        Me.Label5.SetBounds(10, 215, 150, 20)
         Me.Controls.Add(Me.Label5)
         Me.Label30.Name = "Label30"
-        Me.Label30.SetBounds(12, 431, 113, 15)
+        Me.Label30.SetBounds(376, 242, 150, 20)
         Me.Controls.Add(Me.Label30)
         Me.Label14.Name = "Label14"
-        Me.Label14.SetBounds(2, 160, 88, 15)
+        Me.Label14.SetBounds(376, 269, 150, 20)
         Me.Controls.Add(Me.Label14)
         Me.Label20.Name = "Label20"
-        Me.Label20.SetBounds(133, 333, 97, 17)
+        Me.Label20.SetBounds(10, 242, 150, 20)
         Me.Controls.Add(Me.Label20)
         Me.Label12.Name = "Label12"
-        Me.Label12.SetBounds(262, 8, 81, 37)
-        Me.Frame5.Controls.Add(Me.Label12)
+        Me.Label12.SetBounds(10, 269, 150, 20)
+        Me.Controls.Add(Me.Label12)
         Me.Label13.Name = "Label13"
-        Me.Label13.SetBounds(2, 212, 88, 15)
+        Me.Label13.SetBounds(552, 215, 150, 20)
         Me.Controls.Add(Me.Label13)
-        Me.Frame2.Name = "Frame2"
-        Me.Frame2.SetBounds(138, 568, 200, 60)
-        Me.Frame2.Text = "Frame2"
-        Me.Controls.Add(Me.Frame2)
-        Me.Frame4.Name = "Frame4"
-        Me.Frame4.SetBounds(2, 477, 721, 81)
-        Me.Frame4.Text = "Frame4"
-        Me.Controls.Add(Me.Frame4)
-        Me.Frame5.Name = "Frame5"
-        Me.Frame5.SetBounds(282, 71, 440, 80)
-        Me.Frame5.Text = "Frame5"
-        Me.Controls.Add(Me.Frame5)
-        Me.ClientSize = New System.Drawing.Size(1005, 679)
+        Me.ClientSize = New System.Drawing.Size(985, 305)
         Me.Name = "Transferhq_IE"
         Me.Text = "Transferhq_IE"
         Me.ResumeLayout(False)

@@ -1,7 +1,7 @@
 Partial Class TransfersLoanHq
     Inherits System.Windows.Forms.Form
 
-    ' InitializeComponent: the controls its code uses; those TransfersHQCompensazioni also has are laid out as there, the others below.
+    ' InitializeComponent: the controls its code uses, laid out in rows.
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
         Me.NetTransferred = New System.Windows.Forms.TextBox()
@@ -51,144 +51,132 @@ Partial Class TransfersLoanHq
         Me.Frame2 = New System.Windows.Forms.GroupBox()
         Me.SuspendLayout()
         Me.NetTransferred.Name = "NetTransferred"
-        Me.NetTransferred.SetBounds(170, 48, 89, 20)
-        Me.Frame5.Controls.Add(Me.NetTransferred)
+        Me.NetTransferred.SetBounds(168, 10, 120, 20)
+        Me.Controls.Add(Me.NetTransferred)
         Me.Bankcharges.Name = "Bankcharges"
-        Me.Bankcharges.SetBounds(408, 353, 97, 20)
+        Me.Bankcharges.SetBounds(454, 10, 120, 20)
         Me.Controls.Add(Me.Bankcharges)
         Me.grossbirr.Name = "grossbirr"
-        Me.grossbirr.SetBounds(133, 353, 97, 20)
+        Me.grossbirr.SetBounds(740, 10, 120, 20)
         Me.Controls.Add(Me.grossbirr)
         Me.ExchangeRate.Name = "ExchangeRate"
-        Me.ExchangeRate.SetBounds(262, 48, 81, 20)
-        Me.Frame5.Controls.Add(Me.ExchangeRate)
+        Me.ExchangeRate.SetBounds(168, 36, 120, 20)
+        Me.Controls.Add(Me.ExchangeRate)
         Me.received.Name = "received"
-        Me.received.SetBounds(505, 353, 97, 20)
+        Me.received.SetBounds(454, 36, 120, 20)
         Me.Controls.Add(Me.received)
         Me.DataCombo3.Name = "DataCombo3"
-        Me.DataCombo3.SetBounds(10, 568, 200, 21)
+        Me.DataCombo3.SetBounds(582, 36, 200, 21)
         Me.Controls.Add(Me.DataCombo3)
         Me.Label7.Name = "Label7"
-        Me.Label7.SetBounds(133, 49, 95, 15)
+        Me.Label7.SetBounds(10, 10, 150, 20)
         Me.Controls.Add(Me.Label7)
         Me.Label19.Name = "Label19"
-        Me.Label19.SetBounds(602, 333, 89, 17)
+        Me.Label19.SetBounds(10, 36, 150, 20)
         Me.Controls.Add(Me.Label19)
         Me.Label8.Name = "Label8"
-        Me.Label8.SetBounds(170, 8, 89, 37)
-        Me.Frame5.Controls.Add(Me.Label8)
+        Me.Label8.SetBounds(582, 10, 150, 20)
+        Me.Controls.Add(Me.Label8)
         Me.Label6.Name = "Label6"
-        Me.Label6.SetBounds(73, 8, 97, 37)
-        Me.Frame5.Controls.Add(Me.Label6)
+        Me.Label6.SetBounds(296, 10, 150, 20)
+        Me.Controls.Add(Me.Label6)
         Me.Label4.Name = "Label4"
-        Me.Label4.SetBounds(8, 28, 68, 17)
-        Me.Frame5.Controls.Add(Me.Label4)
+        Me.Label4.SetBounds(790, 36, 150, 20)
+        Me.Controls.Add(Me.Label4)
         Me.Label18.Name = "Label18"
-        Me.Label18.SetBounds(408, 333, 97, 17)
+        Me.Label18.SetBounds(612, 99, 150, 20)
         Me.Controls.Add(Me.Label18)
         Me.Label11.Name = "Label11"
-        Me.Label11.SetBounds(356, 298, 57, 15)
+        Me.Label11.SetBounds(376, 63, 150, 20)
         Me.Controls.Add(Me.Label11)
         Me.Label10.Name = "Label10"
-        Me.Label10.SetBounds(1, 123, 57, 15)
+        Me.Label10.SetBounds(296, 36, 150, 20)
         Me.Controls.Add(Me.Label10)
         Me.Label21.Name = "Label21"
-        Me.Label21.SetBounds(-64, 0, 853, 30)
+        Me.Label21.SetBounds(198, 99, 150, 20)
         Me.Controls.Add(Me.Label21)
         Me.ComboLingua.Name = "ComboLingua"
-        Me.ComboLingua.SetBounds(0, 2, 41, 21)
+        Me.ComboLingua.SetBounds(10, 63, 200, 21)
         Me.Controls.Add(Me.ComboLingua)
         Me.Command4.Name = "Command4"
-        Me.Command4.SetBounds(578, 493, 137, 57)
+        Me.Command4.SetBounds(218, 63, 150, 30)
         Me.Command4.Text = "Command4"
         Me.Controls.Add(Me.Command4)
         Me.Numerotransazione.Name = "Numerotransazione"
-        Me.Numerotransazione.SetBounds(218, 568, 120, 20)
+        Me.Numerotransazione.SetBounds(534, 63, 120, 20)
         Me.Controls.Add(Me.Numerotransazione)
         Me.Command1.Name = "Command1"
-        Me.Command1.SetBounds(434, 493, 137, 57)
+        Me.Command1.SetBounds(662, 63, 150, 30)
         Me.Command1.Text = "Command1"
         Me.Controls.Add(Me.Command1)
         Me.Check3.Name = "Check3"
-        Me.Check3.SetBounds(346, 568, 180, 20)
+        Me.Check3.SetBounds(10, 99, 180, 20)
         Me.Check3.Text = "Check3"
         Me.Controls.Add(Me.Check3)
         Me.V_sede.Name = "V_sede"
-        Me.V_sede.SetBounds(534, 568, 120, 20)
+        Me.V_sede.SetBounds(356, 99, 120, 20)
         Me.Controls.Add(Me.V_sede)
         Me.v_progetto.Name = "v_progetto"
-        Me.v_progetto.SetBounds(662, 568, 120, 20)
+        Me.v_progetto.SetBounds(484, 99, 120, 20)
         Me.Controls.Add(Me.v_progetto)
         Me.v_Valuta.Name = "v_Valuta"
-        Me.v_Valuta.SetBounds(790, 568, 120, 20)
+        Me.v_Valuta.SetBounds(770, 99, 120, 20)
         Me.Controls.Add(Me.v_Valuta)
         Me.Description.Name = "Description"
-        Me.Description.SetBounds(10, 595, 120, 20)
+        Me.Description.SetBounds(168, 125, 120, 20)
         Me.Controls.Add(Me.Description)
         Me.DCBanca1.Name = "DCBanca1"
-        Me.DCBanca1.SetBounds(90, 157, 632, 21)
+        Me.DCBanca1.SetBounds(296, 125, 200, 21)
         Me.Controls.Add(Me.DCBanca1)
         Me.DcSpese.Name = "DcSpese"
-        Me.DcSpese.SetBounds(132, 404, 369, 21)
+        Me.DcSpese.SetBounds(662, 125, 200, 21)
         Me.Controls.Add(Me.DcSpese)
         Me.DcTransfer.Name = "DcTransfer"
-        Me.DcTransfer.SetBounds(138, 595, 200, 21)
+        Me.DcTransfer.SetBounds(168, 152, 200, 21)
         Me.Controls.Add(Me.DcTransfer)
         Me.Label3.Name = "Label3"
-        Me.Label3.SetBounds(12, 298, 113, 15)
+        Me.Label3.SetBounds(10, 125, 150, 20)
         Me.Controls.Add(Me.Label3)
         Me.Label13.Name = "Label13"
-        Me.Label13.SetBounds(2, 212, 88, 15)
+        Me.Label13.SetBounds(504, 125, 150, 20)
         Me.Controls.Add(Me.Label13)
         Me.Label20.Name = "Label20"
-        Me.Label20.SetBounds(133, 333, 97, 17)
+        Me.Label20.SetBounds(10, 152, 150, 20)
         Me.Controls.Add(Me.Label20)
         Me.Label12.Name = "Label12"
-        Me.Label12.SetBounds(262, 8, 81, 37)
-        Me.Frame5.Controls.Add(Me.Label12)
+        Me.Label12.SetBounds(376, 152, 150, 20)
+        Me.Controls.Add(Me.Label12)
         Me.Iddate.Name = "Iddate"
-        Me.Iddate.SetBounds(57, 46, 73, 20)
+        Me.Iddate.SetBounds(692, 152, 120, 20)
         Me.Controls.Add(Me.Iddate)
         Me.IdDataBilancio.Name = "IdDataBilancio"
-        Me.IdDataBilancio.SetBounds(346, 595, 120, 20)
+        Me.IdDataBilancio.SetBounds(168, 179, 120, 20)
         Me.Controls.Add(Me.IdDataBilancio)
         Me.ComboSedeAmm.Name = "ComboSedeAmm"
-        Me.ComboSedeAmm.SetBounds(57, 120, 217, 21)
+        Me.ComboSedeAmm.SetBounds(296, 179, 200, 21)
         Me.Controls.Add(Me.ComboSedeAmm)
         Me.ComboSede.Name = "ComboSede"
-        Me.ComboSede.SetBounds(57, 79, 217, 21)
+        Me.ComboSede.SetBounds(662, 179, 200, 21)
         Me.Controls.Add(Me.ComboSede)
         Me.DcProgetto.Name = "DcProgetto"
-        Me.DcProgetto.SetBounds(321, 46, 401, 21)
+        Me.DcProgetto.SetBounds(168, 206, 200, 21)
         Me.Controls.Add(Me.DcProgetto)
         Me.Label15.Name = "Label15"
-        Me.Label15.SetBounds(474, 595, 150, 20)
+        Me.Label15.SetBounds(534, 152, 150, 20)
         Me.Controls.Add(Me.Label15)
         Me.Label14.Name = "Label14"
-        Me.Label14.SetBounds(2, 160, 88, 15)
+        Me.Label14.SetBounds(376, 206, 150, 20)
         Me.Controls.Add(Me.Label14)
         Me.Label22.Name = "Label22"
-        Me.Label22.SetBounds(1, 82, 57, 15)
+        Me.Label22.SetBounds(504, 179, 150, 20)
         Me.Controls.Add(Me.Label22)
         Me.Label2.Name = "Label2"
-        Me.Label2.SetBounds(254, 49, 66, 15)
+        Me.Label2.SetBounds(10, 206, 150, 20)
         Me.Controls.Add(Me.Label2)
         Me.Label1.Name = "Label1"
-        Me.Label1.SetBounds(1, 49, 57, 15)
+        Me.Label1.SetBounds(10, 179, 150, 20)
         Me.Controls.Add(Me.Label1)
-        Me.Frame4.Name = "Frame4"
-        Me.Frame4.SetBounds(2, 477, 721, 81)
-        Me.Frame4.Text = "Frame4"
-        Me.Controls.Add(Me.Frame4)
-        Me.Frame5.Name = "Frame5"
-        Me.Frame5.SetBounds(282, 71, 440, 80)
-        Me.Frame5.Text = "Frame5"
-        Me.Controls.Add(Me.Frame5)
-        Me.Frame2.Name = "Frame2"
-        Me.Frame2.SetBounds(632, 595, 200, 60)
-        Me.Frame2.Text = "Frame2"
-        Me.Controls.Add(Me.Frame2)
-        Me.ClientSize = New System.Drawing.Size(925, 670)
+        Me.ClientSize = New System.Drawing.Size(955, 242)
         Me.Name = "TransfersLoanHq"
         Me.Text = "TransfersLoanHq"
         Me.ResumeLayout(False)
