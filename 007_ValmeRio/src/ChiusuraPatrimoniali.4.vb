@@ -185,6 +185,12 @@ Partial Friend Class ChiusuraPatrimoniali
 
     End Sub
 
+    Private Sub Command4_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command4.Click
+        N_transizione = 0
+        Sede_Passaggio = 0
+        N_riga = 0
+        Me.Close()
+    End Sub
 
     Private Sub Command24_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command24.Click
         ' With no account chosen, the filter form is not opened; the chosen account is handed over
