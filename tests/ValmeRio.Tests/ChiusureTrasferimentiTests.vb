@@ -25,10 +25,11 @@ Public MustInherit Class Contabilita
             Azienda.Sql(db, "insert into gruppicoge (IDGruppo, IdGruppi, Gruppi, category) values (31, 'C.IV.1', @p0, 'A')", "Banche")
             Azienda.Sql(db, "insert into gruppicoge (IDGruppo, IdGruppi, Gruppi, category) values (52, 'D.07', @p0, 'P')", "Trasferimenti")
             Azienda.Sql(db, "insert into conti (IdConto, NomeConto, ContoReport, IdChiave, IdProgetto, IdGruppoCoge, idgruppi, IdMastro, IDTipoConto) values (100, @p0, 'C.IV.1.1', 'C.IV.1.1', 10000001, 31, 'C.IV.1', 3, 1)", "Banca Roma")
+            Azienda.Sql(db, "insert into conti (IdConto, NomeConto, ContoReport, IdChiave, IdProgetto, IdGruppoCoge, idgruppi, IdMastro, IDTipoConto) values (110, @p0, 'C.IV.1.2', 'C.IV.1.2', 10000001, 31, 'C.IV.1.2', 3, 1)", "Banca Nairobi")
             ' The Sitgen accounts of the transfers: funds sent (1), transfers (2), loans to projects (7),
-            ' transfers from the field (28), funds sent between branches (32).
+            ' transfers from the field (28), funds sent between branches (32), income from donors (21).
             For Each conto In {New Object() {210, "Fondi inviati", 1}, New Object() {200, "Trasferimenti", 2}, New Object() {220, "Prestiti a progetti", 7},
-                               New Object() {230, "Trasferimenti da campo", 28}, New Object() {240, "Invii tra sedi", 32}}
+                               New Object() {230, "Trasferimenti da campo", 28}, New Object() {240, "Invii tra sedi", 32}, New Object() {250, "Introiti da donatori", 21}}
                 Azienda.Sql(db, "insert into conti (IdConto, NomeConto, ContoReport, IdChiave, IdProgetto, IdGruppoCoge, idgruppi, IdMastro, IDTipoConto) values (@p0, @p1, @p2, @p2, 10000001, 52, 'D.07', 2, 1)", conto(0), conto(1), "D.07." & CStr(conto(2)))
                 Azienda.Sql(db, "insert into TabellaContiUtiliTransfersHq (id, IDConto, Description) values (@p0, @p1, @p2)", conto(2), conto(0), conto(1))
             Next
@@ -168,6 +169,25 @@ Public Class TrasferimentiTests
         Assert.Contains(CStr(Azienda.Chiama("ModuleTraduzioni", "S_InfoRcdNr")) & numero, messaggi)
         ' The bank to the funds sent between branches (Sitgen 32); funds sent to transfers.
         Assert.Equal("100:0-1000 200:1000-0 210:0-1000 240:1000-0", Movimenti(numero))
+    End Sub
+
+    <Fact>
+    Public Sub IncassoDaDonatoreInSedeRegistraBancaEIntroito()
+        Dim f = Apri("TransferhqLocoIncassoDonor")
+        Controllo(f, "Iddate").Text = "19/03/2024"
+        Scegli(f, "DcProgetto", 10000002)
+        Scegli(f, "DCBanca1", 110)
+        Scegli(f, "DataCombo3", 1001)
+        Controllo(f, "NetTransferred").Text = "500"
+        Controllo(f, "grossbirr").Text = "500"
+        Controllo(f, "ExchangeRate").Text = "1"
+        Controllo(f, "Description").Text = "Donazione"
+        Dim messaggi = Clic(f, "Command1")
+        ' The receipt (bank to donors' income) and its transfer from the NGO to the project.
+        Dim numero = Ultima()
+        Assert.Equal("110:500-0 250:0-500", Movimenti(numero - 1))
+        Assert.Equal("200:0-500 210:500-0", Movimenti(numero))
+        Assert.Equal(2, messaggi.Count)
     End Sub
 
     <Fact>
