@@ -20,9 +20,10 @@ Public MustInherit Class Contabilita
             Azienda.Sql(db, "insert into elencosedi (Città) values (@p0)", "Roma")
             Azienda.Sql(db, "insert into elencosedi (Città) values (@p0)", "Nairobi")
             Azienda.Sql(db, "insert into valute (Id, Descrizione) values (1001, @p0)", "Euro")
+            Azienda.Sql(db, "insert into valute (Id, Descrizione) values (1002, @p0)", "KES")
             Azienda.Sql(db, "insert into progetti (ID, TitoloBreve, IdSede, Chiuso, IdValutaReport, IdDataBilancio) values (10000001, @p0, 1, 0, 1001, @p1)", "ONG", New Date(2023, 12, 31))
             Azienda.Sql(db, "insert into progetti (ID, TitoloBreve, IdSede, Chiuso, IdValutaReport) values (10000002, @p0, 2, 0, 1001)", "Pozzi Kenya")
-            Azienda.Sql(db, "insert into gruppicoge (IDGruppo, IdGruppi, Gruppi, category) values (31, 'C.IV.1', @p0, 'A')", "Banche")
+            Azienda.Sql(db, "insert into gruppicoge (IDGruppo, IdGruppi, Gruppi, category, IDMacro) values (31, 'C.IV.1', @p0, 'A', 3)", "Banche")
             Azienda.Sql(db, "insert into gruppicoge (IDGruppo, IdGruppi, Gruppi, category) values (52, 'D.07', @p0, 'P')", "Trasferimenti")
             Azienda.Sql(db, "insert into conti (IdConto, NomeConto, ContoReport, IdChiave, IdProgetto, IdGruppoCoge, idgruppi, IdMastro, IDTipoConto) values (100, @p0, 'C.IV.1.1', 'C.IV.1.1', 10000001, 31, 'C.IV.1', 3, 1)", "Banca Roma")
             Azienda.Sql(db, "insert into conti (IdConto, NomeConto, ContoReport, IdChiave, IdProgetto, IdGruppoCoge, idgruppi, IdMastro, IDTipoConto) values (110, @p0, 'C.IV.1.2', 'C.IV.1.2', 10000001, 31, 'C.IV.1.2', 3, 1)", "Banca Nairobi")
@@ -188,6 +189,39 @@ Public Class TrasferimentiTests
         Assert.Equal("110:500-0 250:0-500", Movimenti(numero - 1))
         Assert.Equal("200:0-500 210:500-0", Movimenti(numero))
         Assert.Equal(2, messaggi.Count)
+    End Sub
+
+    <Fact>
+    Public Sub UnAcquistoDiValutaSiCorreggeDallaSuaMascheraDiCorrezione()
+        ' Euro from Roma's bank buy shillings on Nairobi's bank (the form TransfersAcquistoValuta).
+        Dim acquisto = Apri("TransfersAcquistoValuta")
+        Controllo(acquisto, "Iddate").Text = "20/03/2024"
+        Scegli(acquisto, "DcProgetto", 10000001)
+        Scegli(acquisto, "DCBanca1", 100)
+        Scegli(acquisto, "DcBanca2", 110)
+        Scegli(acquisto, "DataCombo2", 1002)
+        For Each campo In {New String() {"grossbirr", "13000"}, New String() {"AmountInEuro", "100"}, New String() {"NettoCambiato", "100"}}
+            Controllo(acquisto, campo(0)).Text = campo(1)
+        Next
+        Dim messaggi = Clic(acquisto, "Command1")
+        Azienda.ChiudiForm()
+        Dim numero = Ultima()
+        Assert.Equal("110:100-0 200:0-100", Movimenti(numero))
+        Azienda.Campo("VariabiliComuni", "N_transizione") = numero
+        Azienda.Campo("VariabiliComuni", "Sede_Passaggio") = 1
+        messaggi.AddRange(Azienda.ModaliChiuse(Sub() Azienda.Chiama("ChiamaCorrezioneContabilità", "Correggi_Contabilità")))
+        Assert.True(Azienda.Visibile("TransfersAcquistoValutaCorr"), String.Join("|", messaggi))
+        Dim f = Azienda.Maschera("TransfersAcquistoValutaCorr")
+        For Each campo In {"AmountInEuro", "NettoCambiato"}
+            Controllo(f, campo).Text = "120"
+        Next
+        ' Confirming the receiving bank enables the save.
+        Azienda.Evento(Controllo(f, "DcBanca2"), "OnKeyPress", New KeyPressEventArgs(ChrW(13)))
+        Clic(f, "Command1")
+        ' Both halves of the purchase now carry the corrected euro amount; the form closes.
+        Assert.Equal("100:0-120 210:120-0", Movimenti(numero - 1))
+        Assert.Equal("110:120-0 200:0-120", Movimenti(numero))
+        Assert.False(Azienda.Visibile("TransfersAcquistoValutaCorr"))
     End Sub
 
     <Fact>
