@@ -286,7 +286,7 @@ ErrSql:
     Private Sub DGADCBItem_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DGADCBItem.SelectionChangeCommitted
         If DGADCBItem.SelectedValue Is Nothing Then Exit Sub
         CP_Conto = DGADCBItem.SelectedValue
-        DGADCBItem.Text = DGADCBItem.SelectedItem.ToString
+        DGADCBItem.Text = DGADCBItem.GetItemText(DGADCBItem.SelectedItem)
         DGADescrizione.Focus()
     End Sub
     

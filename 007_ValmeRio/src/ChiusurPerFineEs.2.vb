@@ -265,7 +265,7 @@ Partial Friend Class ChiusurPerFineEs
         ' unchanged.
         If DcProgettoL.SelectedValue Is Nothing Then Exit Sub
         C_Progetto = DcProgettoL.SelectedValue
-        DcProgettoL.Text = DcProgettoL.SelectedItem.ToString
+        DcProgettoL.Text = DcProgettoL.GetItemText(DcProgettoL.SelectedItem)
         Cursor = Cursors.Default
         DataBItem.Focus()
     End Sub

@@ -108,7 +108,7 @@ Partial Friend Class ChiusurPerFineEs
         On Error GoTo WrongData
 WrongData:
         C_ValutaDest = DcDest.SelectedValue
-        DcDest.Text = DcDest.SelectedItem.ToString
+        DcDest.Text = DcDest.GetItemText(DcDest.SelectedItem)
         ' Focus moves on to the exchange rate only once a source currency is also set.
         If IsNt(C_ValutaOr) Then Exit Sub
         TassoCambio.Focus()
@@ -121,7 +121,7 @@ WrongData:
         On Error GoTo WrongData
 WrongData:
         C_ValutaOr = DCOr.SelectedValue
-        DCOr.Text = DCOr.SelectedItem.ToString
+        DCOr.Text = DCOr.GetItemText(DCOr.SelectedItem)
         If IsNt(C_ValutaOr) Then Exit Sub
         DcDest.Focus()
 

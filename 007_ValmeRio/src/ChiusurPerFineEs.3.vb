@@ -238,7 +238,7 @@ continua_a:
         End If
         C_Sede = DCSede.SelectedValue
 
-        DCSede.Text = DCSede.SelectedItem.ToString
+        DCSede.Text = DCSede.GetItemText(DCSede.SelectedItem)
         If Not IsNothing.IsNt(C_Sede) Then
 
             ' The box shows the città of the chosen site, looked up by id, whatever the list item
@@ -341,7 +341,7 @@ continua_a:
         End If
         C_ContoF = DataBItem.SelectedValue
 
-        DataBItem.Text = DataBItem.SelectedItem.ToString
+        DataBItem.Text = DataBItem.GetItemText(DataBItem.SelectedItem)
         If Not IsNothing.IsNt(C_ContoF) Then
 
             ' The display changes to nomeconto then contoreport, the reverse of the F8/F9 list

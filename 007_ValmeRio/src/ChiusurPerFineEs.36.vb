@@ -79,7 +79,7 @@ Partial Friend Class ChiusurPerFineEs
     ' SelectedValue is Nothing when the commit picked no list item.
     If CBRiscP.SelectedValue Is Nothing Then Exit Sub
     C_ContoRiscP = CBRiscP.SelectedValue
-    CBRiscP.Text = CBRiscP.SelectedItem.ToString
+    CBRiscP.Text = CBRiscP.GetItemText(CBRiscP.SelectedItem)
     If IsNt(C_ContoRiscP) = False Then
       CBRiscP.Text = CaricaValore("Conti", "NomeConto", "idConto", C_ContoRiscP)
     End If
@@ -207,7 +207,7 @@ Partial Friend Class ChiusurPerFineEs
 
       On Error Resume Next
       C_contattoRR = DataCombo2.SelectedValue
-      DataCombo2.Text = DataCombo2.SelectedItem.ToString
+      DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
       ' The badge number is refreshed for the newly chosen contact.
       N_Badge = F_Badge(C_contattoRR)
       DescrRisc.Focus()

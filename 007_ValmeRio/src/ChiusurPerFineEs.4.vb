@@ -63,7 +63,7 @@ Partial Friend Class ChiusurPerFineEs
 
 		' SelectedValue is the ID column bound in CaricaValute.
 		C_valuta = DataValute.SelectedValue
-		DataValute.Text = DataValute.SelectedItem.ToString
+		DataValute.Text = DataValute.GetItemText(DataValute.SelectedItem)
 	End Sub
 
 	''' <summary>

@@ -67,7 +67,7 @@ Partial Friend Class ChiusurPerFineEs
 
         Else
             C_ContoCCG = DCBLineCCG.SelectedValue
-            DCBLineCCG.Text = DCBLineCCG.SelectedItem.ToString
+            DCBLineCCG.Text = DCBLineCCG.GetItemText(DCBLineCCG.SelectedItem)
             If IsNt(C_ContoCCG) Then
 
             Else

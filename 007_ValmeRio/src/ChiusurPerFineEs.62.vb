@@ -346,7 +346,7 @@ L0:
         End If
 
         C_GruppoCee = DataComboCee.SelectedValue
-        DataComboCee.Text = DataComboCee.SelectedItem.ToString
+        DataComboCee.Text = DataComboCee.GetItemText(DataComboCee.SelectedItem)
         If Not IsNt(C_GruppoCee) Then
             sql = " select  "
             sql = sql & vbCrLf & "idcodice +' ' +  conto as conto, idcodice, IDMacroContiCoge "

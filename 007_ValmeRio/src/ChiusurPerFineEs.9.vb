@@ -348,7 +348,7 @@ L7:
     Private Sub CBDiffCambiNR_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles CBDiffCambiNR.SelectionChangeCommitted
         If CBDiffCambiNR.SelectedValue Is Nothing Then Exit Sub
         C_DifferenzeCambio = CBDiffCambiNR.SelectedValue
-        CBDiffCambiNR.Text = CBDiffCambiNR.SelectedItem.ToString
+        CBDiffCambiNR.Text = CBDiffCambiNR.GetItemText(CBDiffCambiNR.SelectedItem)
         If Not IsNt(C_DifferenzeCambio) Then ButtonCCG.Focus()
         Exit Sub
         MsgBox(Err.Description)

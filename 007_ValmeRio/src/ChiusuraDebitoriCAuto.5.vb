@@ -238,7 +238,7 @@ avanti:
         ' The project filter is stored before the prompt, so answering No keeps it for later flag
         ' runs while leaving the flags unchanged.
         C_ProgettoComp = CDbl(DcProgettoL.SelectedValue)
-        DcProgettoL.Text = DcProgettoL.SelectedItem.ToString
+        DcProgettoL.Text = DcProgettoL.GetItemText(DcProgettoL.SelectedItem)
 
         If MsgBox(S_Ask_FlagAll, MsgBoxStyle.Question + MsgBoxStyle.YesNo) = MsgBoxResult.No Then Exit Sub
         sql = "update " & NomeTabella & " set spunta = 0 "
@@ -366,7 +366,7 @@ avanti:
 		
         On Error Resume Next
         C_Contatto = CDbl(DataCombo2.SelectedValue)
-		DataCombo2.Text = DataCombo2.SelectedItem.ToString
+		DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
 		
 		
 		If MsgBox(S_Ask_FlagAll, MsgBoxStyle.Question + MsgBoxStyle.YesNo) = MsgBoxResult.No Then Exit Sub

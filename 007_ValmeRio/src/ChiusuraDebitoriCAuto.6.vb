@@ -293,7 +293,7 @@ L0:
         ' set for later flagging.
         Cursor = System.Windows.Forms.Cursors.Default
         C_FiltraComp = DcSedi.SelectedValue
-        DcSedi.Text = DcSedi.SelectedItem.ToString
+        DcSedi.Text = DcSedi.GetItemText(DcSedi.SelectedItem)
         If MsgBox(S_Ask_FlagAll, MsgBoxStyle.Question + vbYesNo) = MsgBoxResult.No Then
             Exit Sub
         End If

@@ -496,7 +496,7 @@ Partial Friend Class ChiusuraPatrimoniali
         If DcProgettoL.SelectedValue Is Nothing Then Exit Sub
 
         C_Progetto = DcProgettoL.SelectedValue
-        DcProgettoL.Text = DcProgettoL.SelectedItem.ToString
+        DcProgettoL.Text = DcProgettoL.GetItemText(DcProgettoL.SelectedItem)
 
         ' A project selection with no document date sends focus back to Data.
         If IsNt(Data.Text) Then

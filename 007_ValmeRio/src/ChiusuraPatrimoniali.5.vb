@@ -306,7 +306,7 @@ uscita:
         C_Conto = DataCombo2.SelectedValue
 
 
-        DataCombo2.Text = DataCombo2.SelectedItem.ToString
+        DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
         CaricaChiusure()
         DataReg.Focus()
 

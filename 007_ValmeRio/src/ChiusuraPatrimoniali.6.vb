@@ -243,7 +243,7 @@ esci:
         If DCSede.SelectedValue Is Nothing Then Exit Sub
         ' The chosen office id is kept in C_Sede, and focus moves on to the account combo.
         C_Sede = DCSede.SelectedValue
-        DCSede.Text = DCSede.SelectedItem.ToString
+        DCSede.Text = DCSede.GetItemText(DCSede.SelectedItem)
         DCSede.Focus()
         DataCombo2.Focus()
     End Sub

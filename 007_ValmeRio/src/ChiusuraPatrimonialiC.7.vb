@@ -133,7 +133,7 @@ Partial Friend Class ChiusuraPatrimonialiC
 		If IsNt(DataReg.Text) Then DataReg.Focus() : Exit Sub
 		Cursor = System.Windows.Forms.Cursors.Default
 		C_Progetto = DcProgettoL.SelectedValue
-		DcProgettoL.Text = DcProgettoL.SelectedItem.ToString
+		DcProgettoL.Text = DcProgettoL.GetItemText(DcProgettoL.SelectedItem)
 		CaricaChiusure()
 		On Error Resume Next
 

@@ -395,7 +395,7 @@ Partial Friend Class ChiusuraPatrimonialiC
         ' Under On Error Resume Next, a SelectedValue that cannot convert to Double leaves the
         ' previous contact in place.
         C_Contatto = DataCombo2.SelectedValue
-        DataCombo2.Text = DataCombo2.SelectedItem.ToString
+        DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
         CaricaChiusure()
         Data.Focus()
     End Sub

@@ -93,7 +93,7 @@ Partial Class ChiusuraPatrimonialiC
 		' then fail.
 		If DCSede.SelectedValue Is Nothing Then Exit Sub
 		C_Sede = DCSede.SelectedValue
-		DCSede.Text = DCSede.SelectedItem.ToString
+		DCSede.Text = DCSede.GetItemText(DCSede.SelectedItem)
 		If IsNothing.IsNt(C_Sede) = False Then 
 			CaricaContatti()
 		End If 

@@ -349,7 +349,7 @@ On Error Resume Next
         ' previous value.
         C_Conto = CDbl(DataCombo2.SelectedValue)
 
-        DataCombo2.Text = DataCombo2.SelectedItem.ToString
+        DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
 
         Data.Focus()
 
@@ -384,7 +384,7 @@ On Error Resume Next
         Cursor = System.Windows.Forms.Cursors.Default
         C_Sede = CDbl(DcSedi.SelectedValue)
 
-        DcSedi.Text = DcSedi.SelectedItem.ToString
+        DcSedi.Text = DcSedi.GetItemText(DcSedi.SelectedItem)
 
         DataCombo2.Focus()
 

@@ -104,7 +104,7 @@ Partial Friend Class I_GiroConto
         If DcProgetto.SelectedValue Is Nothing Then Exit Sub
 
         C_progetto_Debito = DcProgetto.SelectedValue
-        DcProgetto.Text = DcProgetto.SelectedItem.ToString
+        DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
 
         Carica_ContiDebito()
 
@@ -298,7 +298,7 @@ proseguecerca:
         If DCDebito.SelectedValue Is Nothing Then Exit Sub
 
         C_ContoDebito = DCDebito.SelectedValue
-        DCDebito.Text = DCDebito.SelectedItem.ToString
+        DCDebito.Text = DCDebito.GetItemText(DCDebito.SelectedItem)
 
         Descrizione.Focus()
 
@@ -397,7 +397,7 @@ proseguecerca:
         If ComboSede.SelectedValue Is Nothing Then Exit Sub
 
         C_SedeCompetenzaDebito = ComboSede.SelectedValue
-        ComboSede.Text = ComboSede.SelectedItem.ToString
+        ComboSede.Text = ComboSede.GetItemText(ComboSede.SelectedItem)
 
         If IsNothing.IsNt(C_SedeAmmDebito) And Not IsNothing.IsNt(C_SedeCompetenzaDebito) Then
             C_SedeAmmDebito = C_SedeCompetenzaDebito
@@ -440,7 +440,7 @@ proseguecerca:
         If ComboSedeAmm.SelectedValue Is Nothing Then Exit Sub
 
         C_SedeAmmDebito = ComboSedeAmm.SelectedValue
-        ComboSedeAmm.Text = ComboSedeAmm.SelectedItem.ToString
+        ComboSedeAmm.Text = ComboSedeAmm.GetItemText(ComboSedeAmm.SelectedItem)
 
 
         DCDebito.Focus()
@@ -475,7 +475,7 @@ proseguecerca:
         If ComboSedeAmm1.SelectedValue Is Nothing Then Exit Sub
 
         C_SedeAmmCredito = ComboSedeAmm1.SelectedValue
-        ComboSedeAmm1.Text = ComboSedeAmm1.SelectedItem.ToString
+        ComboSedeAmm1.Text = ComboSedeAmm1.GetItemText(ComboSedeAmm1.SelectedItem)
 
 
         DcCredito.Focus()

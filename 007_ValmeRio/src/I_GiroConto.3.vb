@@ -161,7 +161,7 @@ L2:
     Private Sub DC_Valuta_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DC_Valuta.SelectionChangeCommitted
         If DC_Valuta.SelectedValue Is Nothing Then Exit Sub
         C_Valuta = DC_Valuta.SelectedValue
-        DC_Valuta.Text = DC_Valuta.SelectedItem.ToString
+        DC_Valuta.Text = DC_Valuta.GetItemText(DC_Valuta.SelectedItem)
         V_Valuta.Focus()
     End Sub
     Private Sub DC_Valuta_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DC_Valuta.Enter

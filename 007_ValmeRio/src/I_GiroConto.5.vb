@@ -123,7 +123,7 @@ Partial Friend Class I_GiroConto
       Else
          ' The confirm button is enabled only once a transit account has been chosen.
          C_ContoAppoggio = DcCTransitorio.SelectedValue
-         DcCTransitorio.Text = DcCTransitorio.SelectedItem.ToString
+         DcCTransitorio.Text = DcCTransitorio.GetItemText(DcCTransitorio.SelectedItem)
          If Not IsNt(C_ContoAppoggio) Then
             Command1.Enabled = True
             Command1.Focus()
@@ -177,7 +177,7 @@ Partial Friend Class I_GiroConto
          Exit Sub
       Else
          C_SedeCompetenzaCredito = ComboSede1.SelectedValue
-         ComboSede1.Text = ComboSede1.SelectedItem.ToString
+         ComboSede1.Text = ComboSede1.GetItemText(ComboSede1.SelectedItem)
          ' Only the first committed site fills the administrative site. Later changes leave it as
          ' it is.
          If IsNt(C_SedeAmmCredito) And Not IsNt(C_SedeCompetenzaCredito) Then
@@ -226,7 +226,7 @@ Partial Friend Class I_GiroConto
       Else
          ' Must be stored before Carica_ContiCredito, which builds its filter from this field.
          C_progetto_Credito = DcProgetto1.SelectedValue
-         DcProgetto1.Text = DcProgetto1.SelectedItem.ToString
+         DcProgetto1.Text = DcProgetto1.GetItemText(DcProgetto1.SelectedItem)
          ' Only projects above 10000001 take their site from the project. For other projects focus
          ' goes to the site combo so the user picks one.
          If C_progetto_Credito > 10000001 Then

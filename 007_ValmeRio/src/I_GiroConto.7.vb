@@ -105,7 +105,7 @@ Partial Friend Class I_GiroConto
 		
 		'Ok abbiamo scelto dalla griglia il conto
 		C_ContattoCredito = DataCombo4.SelectedValue
-		DataCombo4.Text = DataCombo4.SelectedItem.ToString
+		DataCombo4.Text = DataCombo4.GetItemText(DataCombo4.SelectedItem)
 		
 		'andiamoi a vedere l'idconto legato al contatto
 		

@@ -130,7 +130,7 @@ Partial Friend Class I_GiroConto
         On Error Resume Next
 
         C_ContattoDebito = DataCombo2.SelectedValue
-        DataCombo2.Text = DataCombo2.SelectedItem.ToString
+        DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
 
         If Not IsNt(C_ContattoDebito) Then
             ' On a badge account the contact only supplies a badge number; the chosen debit
@@ -296,7 +296,7 @@ Partial Friend Class I_GiroConto
         If DcCredito.SelectedValue Is Nothing Then Exit Sub
 
         C_ContoCredito = DcCredito.SelectedValue
-        DcCredito.Text = DcCredito.SelectedItem.ToString
+        DcCredito.Text = DcCredito.GetItemText(DcCredito.SelectedItem)
         DcCTransitorio.Focus()
     End Sub
     Private Sub DcCredito_KeyPress(ByVal eventSender As Object, ByVal e As KeyPressEventArgs) Handles DcCredito.KeyPress

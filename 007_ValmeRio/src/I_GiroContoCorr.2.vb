@@ -128,7 +128,7 @@ Partial Friend Class I_GiroContoCorr
         C_ContattoDebito = CDbl(DataCombo2.SelectedValue)
 
 
-        DataCombo2.Text = DataCombo2.SelectedItem.ToString
+        DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
 
         If IsNt(C_ContattoDebito) = False Then
             If F_UsaBadge(C_ContoDebito) = True Then

@@ -19,7 +19,7 @@ Partial Class I_GiroContoCorr
             ' account and badge values in place instead of stopping the handler.
             On Error Resume Next
             C_ContattoCredito = DataCombo4.SelectedValue
-            DataCombo4.Text = DataCombo4.SelectedItem.ToString
+            DataCombo4.Text = DataCombo4.GetItemText(DataCombo4.SelectedItem)
 
 
             ' For a badge account the contact does not choose the account. The badge number is
@@ -211,7 +211,7 @@ Partial Class I_GiroContoCorr
             Exit Sub
         Else
             C_ContoCredito = DcCredito.SelectedValue
-            DcCredito.Text = DcCredito.SelectedItem.ToString
+            DcCredito.Text = DcCredito.GetItemText(DcCredito.SelectedItem)
 
             DcCTransitorio.Focus()
         End If
@@ -402,7 +402,7 @@ Partial Class I_GiroContoCorr
             Exit Sub
         End If
         C_progetto_Debito = DcProgetto.SelectedValue
-        DcProgetto.Text = DcProgetto.SelectedItem.ToString
+        DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
         Carica_ContiDebito()
 
         ' Only project ids above 10000001 carry their own branch through Sede_progetto. Lower ids

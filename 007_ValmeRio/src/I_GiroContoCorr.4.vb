@@ -119,7 +119,7 @@ Partial Friend Class I_GiroContoCorr
     Private Sub DcDebito_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles DCDebito.SelectionChangeCommitted
         If DCDebito.SelectedValue Is Nothing Then Exit Sub
         C_ContoDebito = DCDebito.SelectedValue
-        DCDebito.Text = DCDebito.SelectedItem.ToString
+        DCDebito.Text = DCDebito.GetItemText(DCDebito.SelectedItem)
         Descrizione.Focus()
     End Sub
 
@@ -199,7 +199,7 @@ Partial Friend Class I_GiroContoCorr
     Private Sub ComboSede_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles ComboSede.SelectionChangeCommitted
         If ComboSede.SelectedValue Is Nothing Then Exit Sub
         C_SedeCompetenzaDebito = ComboSede.SelectedValue
-        ComboSede.Text = ComboSede.SelectedItem.ToString
+        ComboSede.Text = ComboSede.GetItemText(ComboSede.SelectedItem)
         ' The admin branch follows the cost branch only when it is still unset, so an earlier
         ' choice is kept.
         If IsNt(C_SedeAmmDebito) = True And IsNt(C_SedeCompetenzaDebito) = False Then
@@ -239,7 +239,7 @@ Partial Friend Class I_GiroContoCorr
     Private Sub ComboSedeAmm_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles ComboSedeAmm.SelectionChangeCommitted
         If ComboSedeAmm.SelectedValue Is Nothing Then Exit Sub
         C_SedeAmmDebito = ComboSedeAmm.SelectedValue
-        ComboSedeAmm.Text = ComboSedeAmm.SelectedItem.ToString
+        ComboSedeAmm.Text = ComboSedeAmm.GetItemText(ComboSedeAmm.SelectedItem)
         DCDebito.Focus()
     End Sub
     Private Sub ComboSedeAmm_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ComboSedeAmm.Enter
@@ -265,7 +265,7 @@ Partial Friend Class I_GiroContoCorr
     Private Sub ComboSedeAmm1_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles ComboSedeAmm1.SelectionChangeCommitted
         If ComboSedeAmm1.SelectedValue Is Nothing Then Exit Sub
         C_SedeAmmCredito = ComboSedeAmm1.SelectedValue
-        ComboSedeAmm1.Text = ComboSedeAmm1.SelectedItem.ToString
+        ComboSedeAmm1.Text = ComboSedeAmm1.GetItemText(ComboSedeAmm1.SelectedItem)
         DcCredito.Focus()
     End Sub
     Private Sub ComboSedeAmm1_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ComboSedeAmm1.Enter

@@ -239,7 +239,7 @@ Err_label:
         If Not (DC_Valuta.SelectedValue Is Nothing) Then
 
             C_Valuta = DC_Valuta.SelectedValue
-            DC_Valuta.Text = DC_Valuta.SelectedItem.ToString
+            DC_Valuta.Text = DC_Valuta.GetItemText(DC_Valuta.SelectedItem)
             V_Valuta.Focus()
         End If
     End Sub

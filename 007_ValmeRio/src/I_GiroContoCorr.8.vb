@@ -100,7 +100,7 @@ Partial Friend Class I_GiroContoCorr
 
         If DcCTransitorio.SelectedValue Is Nothing Then Exit Sub
         C_ContoAppoggio = DcCTransitorio.SelectedValue
-        DcCTransitorio.Text = DcCTransitorio.SelectedItem.ToString()
+        DcCTransitorio.Text = DcCTransitorio.GetItemText(DcCTransitorio.SelectedItem)
 
         ' Command1 becomes usable only once a transit account is set.
         If IsNt(C_ContoAppoggio) = False Then
@@ -159,7 +159,7 @@ Partial Friend Class I_GiroContoCorr
         ' An admin site chosen earlier is kept. It is filled from the competence site only while
         ' still empty.
         C_SedeCompetenzaCredito = ComboSede1.SelectedValue
-        ComboSede1.Text = ComboSede1.SelectedItem.ToString()
+        ComboSede1.Text = ComboSede1.GetItemText(ComboSede1.SelectedItem)
 
         If IsNt(C_SedeAmmCredito) And IsNt(C_SedeCompetenzaCredito) = False Then C_SedeAmmCredito = C_SedeCompetenzaCredito
         ComboSedeAmm1.Text = CaricaValoriControlli.CaricaValore("elencosedi", "città", "idsede", C_SedeAmmCredito)
@@ -195,7 +195,7 @@ Partial Friend Class I_GiroContoCorr
     Private Sub DcProgetto1_SelectionChangeCommitted(ByVal sender As Object, ByVal e As EventArgs) Handles DcProgetto1.SelectionChangeCommitted
         If DcProgetto1.SelectedValue Is Nothing Then Exit Sub
         C_progetto_Credito = DcProgetto1.SelectedValue
-        DcProgetto1.Text = DcProgetto1.SelectedItem.ToString()
+        DcProgetto1.Text = DcProgetto1.GetItemText(DcProgetto1.SelectedItem)
 
         ' A project above 10000001 already fixes its competence site, so focus skips ComboSede1.
         ' Moving focus raises DcProgetto1_Leave, which fills the sites and runs the date checks.

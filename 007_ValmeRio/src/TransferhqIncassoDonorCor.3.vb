@@ -17,7 +17,7 @@ Partial Friend Class TransferhqIncassoDonorCor
     Private Sub DcProgetto_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DcProgetto.SelectionChangeCommitted
         If DcProgetto.SelectedValue Is Nothing Then Return
         C_ProgettoRendiconto = DcProgetto.SelectedValue
-        DcProgetto.Text = DcProgetto.SelectedItem.ToString
+        DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
         Frame4.Enabled = True
         Frame5.Enabled = True
         If C_ProgettoRendiconto > 10000001 Then
@@ -182,7 +182,7 @@ wdl1:
     Private Sub DCBanca1_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DCBanca1.SelectionChangeCommitted
         If DCBanca1.SelectedValue Is Nothing Then Return
         C_contobanca = DCBanca1.SelectedValue
-        DCBanca1.Text = DCBanca1.SelectedItem.ToString
+        DCBanca1.Text = DCBanca1.GetItemText(DCBanca1.SelectedItem)
         If IsNt(C_Contatto) And F_UsaContatto(F_AvereIntroitiDonor) Then
             ' Focus goes to the contact combo only when no contact is chosen and one of the three
             ' income accounts uses contacts or badges. Otherwise the save button is enabled.
@@ -239,7 +239,7 @@ wdl1:
     Private Sub ComboSede_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboSede.SelectionChangeCommitted
         If ComboSede.SelectedValue Is Nothing Then Exit Sub
         C_SedeCompetenza = ComboSede.SelectedValue
-        ComboSede.Text = ComboSede.SelectedItem.ToString
+        ComboSede.Text = ComboSede.GetItemText(ComboSede.SelectedItem)
         ' The administrative office copies the office of competence only while it is still unset.
         ' A later change of competence keeps an earlier administrative choice.
         If IsNt(C_SedeAmm) And Not IsNt(C_SedeCompetenza) Then C_SedeAmm = C_SedeCompetenza
@@ -286,7 +286,7 @@ wdl1:
     Private Sub ComboSedeAmm_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboSedeAmm.SelectionChangeCommitted
         If ComboSedeAmm.SelectedValue Is Nothing Then Exit Sub
         C_SedeAmm = ComboSedeAmm.SelectedValue
-        ComboSedeAmm.Text = ComboSedeAmm.SelectedItem.ToString
+        ComboSedeAmm.Text = ComboSedeAmm.GetItemText(ComboSedeAmm.SelectedItem)
 
         If Not IsNt(C_SedeAmm) Then DataCombo3.Focus()
     End Sub
@@ -409,7 +409,7 @@ errore:
 
         On Error Resume Next
         C_Contatto = DataCombo2.SelectedValue
-        DataCombo2.Text = DataCombo2.SelectedItem.ToString
+        DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
 
         ' The badge is read only for a real contact id, but the save button below is enabled
         ' either way.
@@ -467,7 +467,7 @@ errore:
     Private Sub DataCombo3_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DataCombo3.SelectionChangeCommitted
         If DataCombo3.SelectedValue Is Nothing Then Exit Sub
         C_Valuta_2 = DataCombo3.SelectedValue
-        DataCombo3.Text = DataCombo3.SelectedItem.ToString
+        DataCombo3.Text = DataCombo3.GetItemText(DataCombo3.SelectedItem)
         ' Currency 1001 goes straight to the net amount. Every other currency goes to the gross
         ' field first.
         If C_Valuta_2 = 1001 Then

@@ -9,7 +9,7 @@ Partial Friend Class TransferhqLocoIncassoDonor
 		mBook = DcProgetto.SelectedValue
 		C_ProgettoRendiconto = mBook
 		
-		DcProgetto.Text = DcProgetto.SelectedItem.ToString
+		DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
 		
 		
 		Frame4.Enabled = True
@@ -241,7 +241,7 @@ Partial Friend Class TransferhqLocoIncassoDonor
 		mBook = DCBanca1.SelectedValue
 		C_contobanca = mBook
 		
-		DCBanca1.Text = DCBanca1.SelectedItem.ToString
+		DCBanca1.Text = DCBanca1.GetItemText(DCBanca1.SelectedItem)
 		Command1.Enabled = True
 		' Focus goes to the contact combo only while no contact is set and one of the income
 		' accounts uses contacts or badges. Otherwise it goes to Command1.
@@ -295,7 +295,7 @@ Partial Friend Class TransferhqLocoIncassoDonor
 		mBook = ComboSede.SelectedValue
 		C_SedeCompetenza = mBook
 		
-		ComboSede.Text = ComboSede.SelectedItem.ToString
+		ComboSede.Text = ComboSede.GetItemText(ComboSede.SelectedItem)
 		' Choosing an office also sets the administrative office to the same one. A separate
 		' choice is offered only when UsaSedeAmm is set.
 		C_SedeAmm = C_SedeCompetenza
@@ -358,7 +358,7 @@ Partial Friend Class TransferhqLocoIncassoDonor
 		mBook = ComboSedeAmm.SelectedValue
 		C_SedeAmm = mBook
 		
-		ComboSedeAmm.Text = ComboSedeAmm.SelectedItem.ToString
+		ComboSedeAmm.Text = ComboSedeAmm.GetItemText(ComboSedeAmm.SelectedItem)
 		DataCombo3.Enabled = True
 		DataCombo3.Focus()
 	End Sub
@@ -494,10 +494,10 @@ Partial Friend Class TransferhqLocoIncassoDonor
 		' Errors are ignored from here on. If the selected value does not convert, C_Contatto
 		' keeps its previous value.
 		On Error Resume Next
-		DataCombo2.Text = DataCombo2.SelectedItem.ToString
+		DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
 		mbook = DataCombo2.SelectedValue
 		C_Contatto = mbook
-		DataCombo2.Text = DataCombo2.SelectedItem.ToString
+		DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
 		If Not IsNt(C_Contatto) Then
 			N_Badge = F_Badge(C_Contatto)
 			Command1.Enabled = True
@@ -532,7 +532,7 @@ Partial Friend Class TransferhqLocoIncassoDonor
 		mBook = DataCombo3.SelectedValue
 		C_Valuta_2 = mBook
 		
-		DataCombo3.Text = DataCombo3.SelectedItem.ToString
+		DataCombo3.Text = DataCombo3.GetItemText(DataCombo3.SelectedItem)
 		' Currency 1001 skips the gross field and goes straight to the net amount.
 		If C_Valuta_2 = 1001 Then
 			NetTransferred.Focus()

@@ -82,7 +82,7 @@ Partial Friend Class TransferhqToHq
         End If
         C_progetto_Crendiconto_C = CDbl(DcProgetto.SelectedValue)
         ' The combo text is set from the committed item so it matches the stored id.
-        DcProgetto.Text = DcProgetto.SelectedItem.ToString()
+        DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
 
         Frame4.Enabled = True
         Frame5.Enabled = True
@@ -249,7 +249,7 @@ Partial Friend Class TransferhqToHq
     Private Sub DCBanca1_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles DCBanca1.SelectionChangeCommitted
         If DCBanca1.SelectedValue Is Nothing Then Exit Sub
         C_ContoBanca_C = CDbl(DCBanca1.SelectedValue)
-        DCBanca1.Text = DCBanca1.SelectedItem.ToString()
+        DCBanca1.Text = DCBanca1.GetItemText(DCBanca1.SelectedItem)
 
         ' With no bank charges, no expense account is needed and focus jumps to Command1.
         ' Otherwise the expense account comes next.
@@ -284,7 +284,7 @@ Partial Friend Class TransferhqToHq
         If DcSpese.SelectedValue Is Nothing Then Exit Sub
 
         C_ContoSpese_C = CDbl(DcSpese.SelectedValue)
-        DcSpese.Text = DcSpese.SelectedItem.ToString()
+        DcSpese.Text = DcSpese.GetItemText(DcSpese.SelectedItem)
 
         ' The displayed text is replaced by the account name read from conti by id.
         If Not IsNt(C_ContoSpese_C) Then
@@ -407,7 +407,7 @@ DcSpese_KeyUp_Error:
             Exit Sub
         End If
         C_SedeC = CDbl(ComboSede.SelectedValue)
-        ComboSede.Text = ComboSede.SelectedItem.ToString()
+        ComboSede.Text = ComboSede.GetItemText(ComboSede.SelectedItem)
         ' The administrative office defaults to the office only while it is still unset. A later
         ' change of office does not overwrite an administrative office already chosen.
         If IsNt(C_SedeAmm) And Not IsNt(C_SedeC) Then
@@ -468,7 +468,7 @@ DcSpese_KeyUp_Error:
     Private Sub ComboSedeAmm_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles ComboSedeAmm.SelectionChangeCommitted
         If ComboSedeAmm.SelectedValue Is Nothing Then Exit Sub
         C_SedeAmm = CDbl(ComboSedeAmm.SelectedValue)
-        ComboSedeAmm.Text = ComboSedeAmm.SelectedItem.ToString()
+        ComboSedeAmm.Text = ComboSedeAmm.GetItemText(ComboSedeAmm.SelectedItem)
 
         ' Choosing an administrative office enables both frames, as choosing a project does.
         Frame4.Enabled = True

@@ -163,7 +163,7 @@ Partial Friend Class TransferhqToHq
 		
 		' The selected value is stored as a Double, so the list values must be numeric.
 		C_Contatto = DataCombo2.SelectedValue
-		DataCombo2.Text = DataCombo2.SelectedItem.ToString
+		DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
 		
 		Command1.Enabled = True
 		Command1.Focus()

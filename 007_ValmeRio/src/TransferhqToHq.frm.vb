@@ -269,7 +269,7 @@ Partial Class TransferhqToHq
         ' unchanged.
         If DataCombo3.SelectedValue Is Nothing Then Exit Sub
         C_Valuta_2_C = CDbl(DataCombo3.SelectedValue)
-        DataCombo3.Text = DataCombo3.SelectedItem.ToString
+        DataCombo3.Text = DataCombo3.GetItemText(DataCombo3.SelectedItem)
         grossbirr.Focus()
     End Sub
 

@@ -149,7 +149,7 @@ Partial Friend Class Transferhq_IE
 		' The project id is stored first because the handlers reached by the focus moves below
 		' read it.
 		C_progetto_Crendiconto_C = DcProgetto.SelectedValue
-		DcProgetto.Text = DcProgetto.SelectedItem.ToString
+		DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
 		Frame4.Enabled = True
 		Frame5.Enabled = True
 		
@@ -366,7 +366,7 @@ Partial Friend Class Transferhq_IE
 	Private Sub DCBanca1_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DCBanca1.SelectionChangeCommitted
 		If DCBanca1.SelectedValue Is Nothing Then Exit Sub
 		C_ContoBanca_C = DCBanca1.SelectedValue
-		DCBanca1.Text = DCBanca1.SelectedItem.ToString
+		DCBanca1.Text = DCBanca1.GetItemText(DCBanca1.SelectedItem)
 		DCDestin.Focus()
 	End Sub
 	Private Sub DCBanca1_KeyPress(ByVal eventSender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DCBanca1.KeyPress
@@ -378,7 +378,7 @@ Partial Friend Class Transferhq_IE
 	Private Sub DcSpese_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DcSpese.SelectionChangeCommitted
 		If DcSpese.SelectedValue Is Nothing Then Exit Sub
 		C_ContoSpese_C = DcSpese.SelectedValue
-		DcSpese.Text = DcSpese.SelectedItem.ToString
+		DcSpese.Text = DcSpese.GetItemText(DcSpese.SelectedItem)
 		If IsNothing.IsNt((C_ContoSpese_C)) = False Then
 			
 			Command1.Enabled = True
@@ -441,7 +441,7 @@ Partial Friend Class Transferhq_IE
 	Private Sub DcDCambio_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DcDCambio.SelectionChangeCommitted
 		If DcDCambio.SelectedValue Is Nothing Then Exit Sub
 		C_ContoDiffC = DcDCambio.SelectedValue
-		DcDCambio.Text = DcDCambio.SelectedItem.ToString
+		DcDCambio.Text = DcDCambio.GetItemText(DcDCambio.SelectedItem)
 		Command1.Enabled = True
 		Command1.Focus()
 	End Sub
@@ -466,7 +466,7 @@ Partial Friend Class Transferhq_IE
 		If ComboSede.SelectedValue Is Nothing Then Exit Sub
 		
 		C_SedeC = ComboSede.SelectedValue
-		ComboSede.Text = ComboSede.SelectedItem.ToString
+		ComboSede.Text = ComboSede.GetItemText(ComboSede.SelectedItem)
 		' The administrative site defaults to the operating site when none is set.
 		If IsNothing.IsNt((C_SedeAmm)) = True And IsNothing.IsNt((C_SedeC)) = False Then C_SedeAmm = C_SedeC
 		If IsNothing.IsNt((C_SedeC)) = False And C_progetto_Crendiconto_C > 10000001 Then

@@ -190,7 +190,7 @@ Partial Friend Class Transferhq_IE
         If DCDestin.SelectedValue Is Nothing Then Exit Sub
         C_Contatto = DCDestin.SelectedValue
         '
-        DCDestin.Text = DCDestin.SelectedItem.ToString
+        DCDestin.Text = DCDestin.GetItemText(DCDestin.SelectedItem)
         '31 01 2015
         N_Badge = F_Badge(C_Contatto)
 

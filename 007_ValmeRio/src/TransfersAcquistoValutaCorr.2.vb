@@ -145,7 +145,7 @@ Partial Friend Class TransfersAcquistoValutaCorr
    Private Sub DcProgetto_SelectionChangeCommitted(ByVal sender As Object, ByVal e As EventArgs) Handles DcProgetto.SelectionChangeCommitted
       If Not DcProgetto.SelectedValue Is Nothing Then
          C_ProgettoRendiconto = DcProgetto.SelectedValue
-         DcProgetto.Text = DcProgetto.SelectedItem.ToString()
+         DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
 
 			' Only project values above 10000000 look up their office; otherwise the office combo
 			' is opened for manual choice.
@@ -291,7 +291,7 @@ progresso_rapido:
          Exit Sub
       Else
          C_ContoDebito = DCBanca1.SelectedValue
-         DCBanca1.Text = DCBanca1.SelectedItem.ToString()
+         DCBanca1.Text = DCBanca1.GetItemText(DCBanca1.SelectedItem)
          Bankcharges.Focus()
       End If
    End Sub
@@ -346,7 +346,7 @@ progresso_rapido:
 			Exit Sub
 		Else
 			C_SedeC = ComboSede.SelectedValue
-			ComboSede.Text = ComboSede.SelectedItem.ToString()
+			ComboSede.Text = ComboSede.GetItemText(ComboSede.SelectedItem)
 			If IsNothing.IsNt(C_SedeAmm) = True And IsNothing.IsNt(C_SedeC) = False Then
 				C_SedeAmm = C_SedeC
 			End If
@@ -390,7 +390,7 @@ progresso_rapido:
 			Exit Sub
 		Else
 			C_SedeAmm = ComboSedeAMM.SelectedValue
-			ComboSedeAMM.Text = ComboSedeAMM.SelectedItem.ToString()
+			ComboSedeAMM.Text = ComboSedeAMM.GetItemText(ComboSedeAMM.SelectedItem)
 			' Choosing the administrative office is what enables amount entry when UsaSedeAmm is
 			' on.
 			AmountInEuro.Enabled = True

@@ -238,7 +238,7 @@ EventExitSub:
         ' Nothing is selected when the list is empty or the text does not match an item.
         If DcBanca2.SelectedValue Is Nothing Then Exit Sub
         C_ContoCredito = DcBanca2.SelectedValue
-        DcBanca2.Text = DcBanca2.SelectedItem.ToString
+        DcBanca2.Text = DcBanca2.GetItemText(DcBanca2.SelectedItem)
         Command1.Enabled = True
         Command1.Focus()
     End Sub
@@ -256,7 +256,7 @@ EventExitSub:
                 ByVal e As System.EventArgs) Handles DcSpese.SelectionChangeCommitted
         If DcSpese.SelectedValue Is Nothing Then Exit Sub
         C_ContoSpese = DcSpese.SelectedValue
-        DcSpese.Text = DcSpese.SelectedItem.ToString
+        DcSpese.Text = DcSpese.GetItemText(DcSpese.SelectedItem)
         ' The next step opens only once an expense account has been chosen.
         If Not IsNt(C_ContoSpese) Then
             DataCombo2.Enabled = True

@@ -223,7 +223,7 @@ Resume Next
 
 		' This currency is applied to both ledger rows.
 		C_ValutaCredito = DataCombo2.SelectedValue
-		DataCombo2.Text = DataCombo2.SelectedItem.ToString
+		DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
 		grossbirr.Focus()
 	End Sub
 	
@@ -240,7 +240,7 @@ Resume Next
 		End If
 		C_Contatto = DataCombo4.SelectedValue
 
-		DataCombo4.Text = DataCombo4.SelectedItem.ToString
+		DataCombo4.Text = DataCombo4.GetItemText(DataCombo4.SelectedItem)
 		' The currency list is enabled only after a contact has been picked.
 		DataCombo2.Enabled = True
 		DataCombo2.Focus()

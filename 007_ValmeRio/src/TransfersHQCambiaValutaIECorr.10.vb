@@ -95,7 +95,7 @@ Partial Friend Class TransfersHQCambiaValutaIECorr
             Exit Sub
         End If
         C_SedeCompetenza_C = ComboSede1.SelectedValue
-        ComboSede1.Text = ComboSede1.SelectedItem.ToString
+        ComboSede1.Text = ComboSede1.GetItemText(ComboSede1.SelectedItem)
 
         If IsNothing.IsNt(C_SedeAmm1) And IsNothing.IsNt(C_SedeCompetenza_C) = False Then
             C_SedeAmm1 = C_SedeCompetenza_C
@@ -139,7 +139,7 @@ Partial Friend Class TransfersHQCambiaValutaIECorr
             Exit Sub
         End If
         C_progetto_Crendiconto_C = DcProgetto1.SelectedValue
-        DcProgetto1.Text = DcProgetto1.SelectedItem.ToString
+        DcProgetto1.Text = DcProgetto1.GetItemText(DcProgetto1.SelectedItem)
 
         ' For projects above 10000001 the office combo is skipped, because Leave derives the
         ' office from the project.

@@ -9,7 +9,7 @@ Partial Friend Class TransfersHQCambiaValutaIECorr
         End If
 
         C_ValutaC = DataCombo2.SelectedValue
-        DataCombo2.Text = DataCombo2.SelectedItem.ToString
+        DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
         ' For currency 1001 the net transferred amount is the converted amount.
         If C_ValutaC = 1001 Then
             CambiatiInforEuro.Text = NetTransferred.Text

@@ -366,7 +366,7 @@ Partial Friend Class TransfersHQCambiaValutaIECorr
 		
 		If DcProgetto.SelectedValue Is Nothing Then Exit Sub
 		C_ProgettoRendiconto = DcProgetto.SelectedValue
-		DcProgetto.Text = DcProgetto.SelectedItem.ToString
+		DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
 		
         ' Keeps the first project chosen. Later selections do not overwrite it.
         If IsNothing.IsNt(C_progetto_Crendiconto_C) Then C_progetto_Crendiconto_C = C_ProgettoRendiconto

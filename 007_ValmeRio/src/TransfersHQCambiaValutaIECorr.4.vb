@@ -114,7 +114,7 @@ errore:
         ' Option Strict Off converts SelectedValue to Double implicitly. A non-numeric value
         ' raises an InvalidCastException.
         C_contobanca = DCBanca1.SelectedValue
-        DCBanca1.Text = DCBanca1.SelectedItem.ToString
+        DCBanca1.Text = DCBanca1.GetItemText(DCBanca1.SelectedItem)
         C_idgruppo2 = Conto_Collegato(C_contobanca)
         Descrizione.Focus()
     End Sub
@@ -157,7 +157,7 @@ errore:
             Exit Sub
         End If
         C_SedeC = ComboSede.SelectedValue
-        ComboSede.Text = ComboSede.SelectedItem.ToString
+        ComboSede.Text = ComboSede.GetItemText(ComboSede.SelectedItem)
 
         ' A chosen competence site never overwrites an administrative site already set.
         If IsNt(C_SedeAmm) And Not IsNt(C_SedeC) Then C_SedeAmm = C_SedeC
@@ -209,7 +209,7 @@ errore:
             Exit Sub
         End If
         C_SedeAmm = ComboSedeAmm.SelectedValue
-        ComboSedeAmm.Text = ComboSedeAmm.SelectedItem.ToString
+        ComboSedeAmm.Text = ComboSedeAmm.GetItemText(ComboSedeAmm.SelectedItem)
         Visualizza()
         DataCombo1.Focus()
     End Sub
@@ -239,7 +239,7 @@ errore:
             Exit Sub
         End If
         C_SedeAmm1 = ComboSedeAmm1.SelectedValue
-        ComboSedeAmm1.Text = ComboSedeAmm1.SelectedItem.ToString
+        ComboSedeAmm1.Text = ComboSedeAmm1.GetItemText(ComboSedeAmm1.SelectedItem)
         DataCombo2.Focus()
     End Sub
     Private Sub ComboSedeAmm1_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ComboSedeAmm1.Enter

@@ -345,7 +345,7 @@ Condlerr:
         End If
         C_ValutaSC = DataCombo1.SelectedValue
 
-        DataCombo1.Text = DataCombo1.SelectedItem.ToString
+        DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem)
         ' Shows the currency description read from valute for the chosen id.
         If Not IsNt(C_ValutaSC) Then DataCombo1.Text = CaricaValore("valute", "descrizione", "id", C_ValutaSC)
         AmountInCurrency.Focus()

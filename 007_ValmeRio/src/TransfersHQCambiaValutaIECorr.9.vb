@@ -312,7 +312,7 @@ Partial Friend Class TransfersHQCambiaValutaIECorr
         If DcBanca2.SelectedValue Is Nothing Then Exit Sub
         ' The chosen bank account sets C_idgruppo2_C, which is saved as idgruppo2.
         C_ContoBanca_C = CDbl(DcBanca2.SelectedValue)
-        DcBanca2.Text = DcBanca2.SelectedItem.ToString()
+        DcBanca2.Text = DcBanca2.GetItemText(DcBanca2.SelectedItem)
         C_idgruppo2_C = Conto_Collegato(C_ContoBanca_C)
         DcSpese.Focus()
     End Sub
@@ -333,7 +333,7 @@ Partial Friend Class TransfersHQCambiaValutaIECorr
 
 
         C_ContoSpese_C = CDbl(DcSpese.SelectedValue)
-        DcSpese.Text = DcSpese.SelectedItem.ToString()
+        DcSpese.Text = DcSpese.GetItemText(DcSpese.SelectedItem)
         ' The chosen expense account sets C_idgruppo1_C, which is saved as idgruppo1.
         C_idgruppo1_C = Conto_Collegato(C_ContoSpese_C)
         ' Focus moves on once an expense account is set, or when there are no bank charges to
@@ -363,7 +363,7 @@ Partial Friend Class TransfersHQCambiaValutaIECorr
 
         If DcDCambio.SelectedValue Is Nothing Then Exit Sub
         C_ContoDiffC = CDbl(DcDCambio.SelectedValue)
-        DcDCambio.Text = DcDCambio.SelectedItem.ToString()
+        DcDCambio.Text = DcDCambio.GetItemText(DcDCambio.SelectedItem)
         ' Saving is enabled once an exchange-difference account is chosen, or when there is no
         ' difference to book.
         If Not IsNt(C_ContoDiffC) Or IsNt(DiffCambioCambiati.Text) Then

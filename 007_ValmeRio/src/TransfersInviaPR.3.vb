@@ -61,7 +61,7 @@ Partial Friend Class TransfersInviaPR
         If DcProgetto.SelectedValue Is Nothing Then
         Else
             C_progetto_Crendiconto_C = CDbl(DcProgetto.SelectedValue)
-            DcProgetto.Text = DcProgetto.SelectedItem.ToString()
+            DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
 
             Frame4.Enabled = True
             Frame5.Enabled = True
@@ -262,7 +262,7 @@ Partial Friend Class TransfersInviaPR
         If DCBanca1.SelectedValue Is Nothing Then
         Else
             C_ContoBanca_C = CDbl(DCBanca1.SelectedValue)
-            DCBanca1.Text = DCBanca1.SelectedItem.ToString()
+            DCBanca1.Text = DCBanca1.GetItemText(DCBanca1.SelectedItem)
             ' A bank account that uses contacts needs a donor next. Otherwise, with no bank
             ' charges, the charge account is skipped and saving is enabled.
             If F_UsaContatto(C_ContoBanca_C) = True Then
@@ -316,7 +316,7 @@ Partial Friend Class TransfersInviaPR
             ' of the selected value.
             On Error Resume Next
             C_contatto = CDbl(DcDonor.SelectedValue)
-            DcDonor.Text = DcDonor.SelectedItem.ToString()
+            DcDonor.Text = DcDonor.GetItemText(DcDonor.SelectedItem)
             If IsNt(Bankcharges.Text) Then
                 Command1.Enabled = True
                 Command1.Focus()
@@ -426,7 +426,7 @@ acapo:
 
         Else
             C_ContoSpese_C = CDbl(DcSpese.SelectedValue)
-            DcSpese.Text = DcSpese.SelectedItem.ToString()
+            DcSpese.Text = DcSpese.GetItemText(DcSpese.SelectedItem)
 
             If IsNt(C_ContoSpese_C) = False Then
                 Command1.Enabled = True

@@ -6,7 +6,7 @@ Partial Friend Class TransfersInviaPR
             Exit Sub
         End If
         C_SedeC = ComboSede.SelectedValue
-        ComboSede.Text = ComboSede.SelectedItem.ToString
+        ComboSede.Text = ComboSede.GetItemText(ComboSede.SelectedItem)
 
         ' The administrative site follows the site only while no administrative site has been set
         ' yet.
@@ -70,7 +70,7 @@ Partial Friend Class TransfersInviaPR
             Exit Sub
         End If
         C_SedeAmm = ComboSedeAmm.SelectedValue
-        ComboSedeAmm.Text = ComboSedeAmm.SelectedItem.ToString
+        ComboSedeAmm.Text = ComboSedeAmm.GetItemText(ComboSedeAmm.SelectedItem)
 
         Frame4.Enabled = True
         Frame5.Enabled = True
@@ -313,7 +313,7 @@ Partial Friend Class TransfersInviaPR
             Exit Sub
         End If
         C_Valuta_2_C = DataCombo3.SelectedValue
-        DataCombo3.Text = DataCombo3.SelectedItem.ToString
+        DataCombo3.Text = DataCombo3.GetItemText(DataCombo3.SelectedItem)
         grossbirr.Focus()
     End Sub
 

@@ -60,7 +60,7 @@ Partial Friend Class TransfersLoanHq
 		If Not (DcProgetto.SelectedValue Is Nothing) Then
 			' SelectedValue is converted to Double at run time under Option Strict Off.
 			C_progetto_Crendiconto_C = DcProgetto.SelectedValue
-			DcProgetto.Text = DcProgetto.SelectedItem.ToString()
+			DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
 			Frame4.Enabled = True
 			Frame5.Enabled = True
 			' Above 10000001 the office comes from the project, so focus skips ComboSede.
@@ -270,7 +270,7 @@ tita: sql = sql & vbCrLf & " titolobreve like '%" & Controlla_Likestringa((DcPro
 		
 		If Not (DCBanca1.SelectedValue Is Nothing) Then
 			C_ContoBanca_C = DCBanca1.SelectedValue
-			DCBanca1.Text = DCBanca1.SelectedItem.ToString()
+			DCBanca1.Text = DCBanca1.GetItemText(DCBanca1.SelectedItem)
 			' With no bank charges the charge account is not needed, so saving is enabled straight
 			' away.
 			If IsNt(Bankcharges.Text) Then
@@ -302,7 +302,7 @@ tita: sql = sql & vbCrLf & " titolobreve like '%" & Controlla_Likestringa((DcPro
 		
 		If Not (DcSpese.SelectedValue Is Nothing) Then
 			C_ContoSpese_C = DcSpese.SelectedValue
-			DcSpese.Text = DcSpese.SelectedItem.ToString()
+			DcSpese.Text = DcSpese.GetItemText(DcSpese.SelectedItem)
 			
 			If Not IsNt(C_ContoSpese_C) Then
 				Command1.Enabled = True
@@ -417,7 +417,7 @@ tita: sql = sql & vbCrLf & " titolobreve like '%" & Controlla_Likestringa((DcPro
 		If ComboSede.SelectedValue Is Nothing Then Exit Sub
 		
 		C_SedeC = ComboSede.SelectedValue
-		ComboSede.Text = ComboSede.SelectedItem.ToString()
+		ComboSede.Text = ComboSede.GetItemText(ComboSede.SelectedItem)
 		' The administrative office defaults to the office only while it is unset. A later change
 		' of office does not overwrite it.
 		If IsNt(C_SedeAmm) And Not IsNt(C_SedeC) Then
@@ -499,7 +499,7 @@ tita: sql = sql & vbCrLf & " titolobreve like '%" & Controlla_Likestringa((DcPro
 		If ComboSedeAmm.SelectedValue Is Nothing Then Exit Sub
 		
 		C_SedeAmm = ComboSedeAmm.SelectedValue
-		ComboSedeAmm.Text = ComboSedeAmm.SelectedItem.ToString()
+		ComboSedeAmm.Text = ComboSedeAmm.GetItemText(ComboSedeAmm.SelectedItem)
 		Frame4.Enabled = True
 		Frame5.Enabled = True
 		DataCombo3.Focus()

@@ -253,7 +253,7 @@ Partial Friend Class TransfersLoanHq
 		' C_Valuta_2_C stays 0 until a currency is committed here, and the save refuses a zero
 		' currency.
 		C_Valuta_2_C = DataCombo3.SelectedValue
-		DataCombo3.Text = DataCombo3.SelectedItem.ToString
+		DataCombo3.Text = DataCombo3.GetItemText(DataCombo3.SelectedItem)
 		grossbirr.Focus()
 	End Sub
 

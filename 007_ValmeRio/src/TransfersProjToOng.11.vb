@@ -335,7 +335,7 @@ EventExitSub:
         If DcBanca2.SelectedValue Is Nothing Then Exit Sub
 
         C_ContoBanca_C = DcBanca2.SelectedValue
-        DcBanca2.Text = DcBanca2.SelectedItem.ToString
+        DcBanca2.Text = DcBanca2.GetItemText(DcBanca2.SelectedItem)
         DcSpese.Focus()
     End Sub
     Private Sub DCBanca2_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DcBanca2.Leave
@@ -354,7 +354,7 @@ EventExitSub:
         If DcSpese.SelectedValue Is Nothing Then Exit Sub
 
         C_ContoSpese_C = DcSpese.SelectedValue
-        DcSpese.Text = DcSpese.SelectedItem.ToString
+        DcSpese.Text = DcSpese.GetItemText(DcSpese.SelectedItem)
         If Not IsNt(C_ContoSpese_C) Or IsNt(Bankcharges.Text) Then DcDCambio.Focus()
     End Sub
     Private Sub DcSpese_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DcSpese.Enter
@@ -375,7 +375,7 @@ EventExitSub:
         If DcDCambio.SelectedValue Is Nothing Then Exit Sub
 
         C_ContoDiffC = DcDCambio.SelectedValue
-        DcDCambio.Text = DcDCambio.SelectedItem.ToString
+        DcDCambio.Text = DcDCambio.GetItemText(DcDCambio.SelectedItem)
         ' Saving is enabled once an exchange-difference account is chosen or when there is no
         ' difference to post.
         If Not IsNt(C_ContoDiffC) Or IsNt(DiffCambioCambiati.Text) Then

@@ -89,7 +89,7 @@ Partial Public Class TransfersProjToOng
         ' The committed value becomes the competent office id before the administrative office is
         ' derived from it.
         C_SedeCompetenza_C = ComboSede1.SelectedValue
-        ComboSede1.Text = ComboSede1.SelectedItem.ToString
+        ComboSede1.Text = ComboSede1.GetItemText(ComboSede1.SelectedItem)
         If IsNothing.IsNt(C_SedeAmm1) And Not IsNothing.IsNt(C_SedeCompetenza_C) Then C_SedeAmm1 = C_SedeCompetenza_C
         If Not IsNothing.IsNt(C_SedeCompetenza_C) Then
 

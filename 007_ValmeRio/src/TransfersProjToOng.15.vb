@@ -8,7 +8,7 @@ Partial Public Class TransfersProjToOng
         If DataCombo2.SelectedValue Is Nothing Then Exit Sub
 
         C_ValutaC = CDbl(DataCombo2.SelectedValue)
-        DataCombo2.Text = CStr(DataCombo2.SelectedItem.ToString)
+        DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
         ' With currency 1001 the euro value sent is the net transferred itself, so it is copied
         ' without conversion. SalvaRiga reads it as the amount transferred.
         If C_ValutaC = 1001 Then
@@ -37,7 +37,7 @@ Partial Public Class TransfersProjToOng
 
         If DataCombo4.SelectedValue Is Nothing Then Exit Sub
         C_Contatto = CDbl(DataCombo4.SelectedValue)
-        DataCombo4.Text = CStr(DataCombo4.SelectedItem.ToString)
+        DataCombo4.Text = DataCombo4.GetItemText(DataCombo4.SelectedItem)
 
         ' The save button is enabled only after a charges account is set. This check repeats on
         ' Enter and on key press.

@@ -278,7 +278,7 @@ Partial Public Class TransfersProjToOng
         ' SelectedValue is converted to Double implicitly. A failure there is skipped by the
         ' handler above.
         C_ProgettoRendiconto = DcProgetto.SelectedValue
-        DcProgetto.Text = DcProgetto.SelectedItem.ToString
+        DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
         ' Project 10000001 is the only one whose office is chosen by hand. The white background
         ' marks ComboSede as editable for it.
         If C_ProgettoRendiconto = 10000001 Then
@@ -418,7 +418,7 @@ Partial Public Class TransfersProjToOng
 
         If DCBanca1.SelectedValue Is Nothing Then Exit Sub
         C_contobanca = DCBanca1.SelectedValue
-        DCBanca1.Text = DCBanca1.SelectedItem.ToString
+        DCBanca1.Text = DCBanca1.GetItemText(DCBanca1.SelectedItem)
         Description.Focus()
 
 
@@ -461,7 +461,7 @@ Partial Public Class TransfersProjToOng
     Private Sub ComboSede_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles ComboSede.SelectionChangeCommitted
         If ComboSede.SelectedValue Is Nothing Then Exit Sub
         C_SedeC = ComboSede.SelectedValue
-        ComboSede.Text = ComboSede.SelectedItem.ToString
+        ComboSede.Text = ComboSede.GetItemText(ComboSede.SelectedItem)
         ' Only an empty administrative office is filled from the chosen office. An existing one is
         ' kept.
         If IsNt(C_SedeAmm) And Not IsNt(C_SedeC) Then

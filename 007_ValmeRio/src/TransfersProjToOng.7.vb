@@ -3,7 +3,7 @@ Partial Public Class TransfersProjToOng
 	Private Sub ComboSedeAmm_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboSedeAmm.SelectionChangeCommitted
 		If ComboSedeAmm.SelectedValue Is Nothing Then Return
 		C_SedeAmm = ComboSedeAmm.SelectedValue
-		ComboSedeAmm.Text = ComboSedeAmm.SelectedItem.ToString
+		ComboSedeAmm.Text = ComboSedeAmm.GetItemText(ComboSedeAmm.SelectedItem)
 		Visualizza()
 		DataCombo1.Focus()
 	End Sub
@@ -37,7 +37,7 @@ Partial Public Class TransfersProjToOng
 	Private Sub ComboSedeAmm1_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboSedeAmm1.SelectionChangeCommitted
 		If ComboSedeAmm1.SelectedValue Is Nothing Then Return
 		C_SedeAmm1 = ComboSedeAmm1.SelectedValue
-		ComboSedeAmm1.Text = ComboSedeAmm1.SelectedItem.ToString
+		ComboSedeAmm1.Text = ComboSedeAmm1.GetItemText(ComboSedeAmm1.SelectedItem)
 		DataCombo2.Focus()
 	End Sub
 	Private Sub ComboSedeAmm1_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ComboSedeAmm1.Enter
@@ -311,7 +311,7 @@ ErrHand:
 	Private Sub DataCombo1_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataCombo1.SelectionChangeCommitted
 		If DataCombo1.SelectedValue Is Nothing Then Return
 		C_ValutaSC = DataCombo1.SelectedValue
-		DataCombo1.Text = DataCombo1.SelectedItem.ToString
+		DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem)
 		If Not IsNothing.IsNt(C_ValutaSC) Then
 			' The destination currency follows the source currency whenever a source currency is
 			' chosen.

@@ -393,7 +393,7 @@ Partial Friend Class TransfersProjToOngCor
             C_ContoBanca_C = CDbl(DcBanca2.SelectedValue) ' il conto lo prendo direttamente dal caricamento, porche'
 
             'su questo conto possono esistere più registrazioni
-            DcBanca2.Text = DcBanca2.SelectedItem.ToString
+            DcBanca2.Text = DcBanca2.GetItemText(DcBanca2.SelectedItem)
             DcSpese.Focus()
         End If
 

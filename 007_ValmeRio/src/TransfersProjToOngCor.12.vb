@@ -27,7 +27,7 @@ Partial Friend Class TransfersProjToOngCor
         ' With nothing selected, the stored account id keeps its previous value.
         If DcSpese.SelectedValue Is Nothing Then Exit Sub
         C_ContoSpese_C = DcSpese.SelectedValue
-        DcSpese.Text = DcSpese.SelectedItem.ToString
+        DcSpese.Text = DcSpese.GetItemText(DcSpese.SelectedItem)
 
         ' Move on once an expense account is chosen, or when there are no charges to book.
         If Not IsNt(C_ContoSpese_C) Or IsNt(Bankcharges.Text) Then
@@ -65,7 +65,7 @@ Partial Friend Class TransfersProjToOngCor
 
         If DcDCambio.SelectedValue Is Nothing Then Exit Sub
         C_ContoDiffC = DcDCambio.SelectedValue
-        DcDCambio.Text = DcDCambio.SelectedItem.ToString
+        DcDCambio.Text = DcDCambio.GetItemText(DcDCambio.SelectedItem)
 
         ' Saving is enabled once a difference account is chosen, or when there is no exchange
         ' difference to book.
@@ -228,7 +228,7 @@ Partial Friend Class TransfersProjToOngCor
 
         If ComboSede1.SelectedValue Is Nothing Then Exit Sub
         C_SedeCompetenza_C = ComboSede1.SelectedValue
-        ComboSede1.Text = ComboSede1.SelectedItem.ToString
+        ComboSede1.Text = ComboSede1.GetItemText(ComboSede1.SelectedItem)
         ' Same rule as on entry: an administrative office that is already set is not overwritten.
         If IsNt(C_SedeAmm1) And Not IsNt(C_SedeCompetenza_C) Then
             C_SedeAmm1 = C_SedeCompetenza_C

@@ -8,7 +8,7 @@ Partial Friend Class TransfersProjToOngCor
 
         If DataCombo2.SelectedValue Is Nothing Then Exit Sub
         C_ValutaC = DataCombo2.SelectedValue
-        DataCombo2.Text = DataCombo2.SelectedItem.ToString
+        DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
 
         ' With currency id 1001 the converted amount is the net transferred amount itself, so no
         ' rate applies.
@@ -30,7 +30,7 @@ Partial Friend Class TransfersProjToOngCor
 
         If DataCombo4.SelectedValue Is Nothing Then Exit Sub
         C_Contatto = DataCombo4.SelectedValue
-        DataCombo4.Text = DataCombo4.SelectedItem.ToString
+        DataCombo4.Text = DataCombo4.GetItemText(DataCombo4.SelectedItem)
 
 
         ' The save button is enabled only once a charges account is set, because both receipt and

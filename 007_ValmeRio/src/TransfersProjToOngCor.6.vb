@@ -299,7 +299,7 @@ Partial Friend Class TransfersProjToOngCor
     Private Sub DcProgetto_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DcProgetto.SelectionChangeCommitted
         If DcProgetto.SelectedValue Is Nothing Then Exit Sub
         C_ProgettoRendiconto = DcProgetto.SelectedValue
-        DcProgetto.Text = DcProgetto.SelectedItem.ToString
+        DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
         DiffCambioCambiati.ReadOnly = False
         DiffCambioCambiati.BackColor = System.Drawing.ColorTranslator.FromOle(&HFFFFFF)
         CambiatiInforEuro.ReadOnly = False
@@ -446,7 +446,7 @@ Partial Friend Class TransfersProjToOngCor
     Private Sub DCBanca1_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DCBanca1.SelectionChangeCommitted
         If DCBanca1.SelectedValue Is Nothing Then Exit Sub
         C_contobanca = DCBanca1.SelectedValue
-        DCBanca1.Text = DCBanca1.SelectedItem.ToString
+        DCBanca1.Text = DCBanca1.GetItemText(DCBanca1.SelectedItem)
         Description.Focus()
     End Sub
     Private Sub DCBanca1_KeyPress(ByVal eventSender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DCBanca1.KeyPress

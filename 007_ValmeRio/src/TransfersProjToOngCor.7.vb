@@ -30,7 +30,7 @@ Partial Class TransfersProjToOngCor
             Exit Sub
         End If
         C_SedeC = ComboSede.SelectedValue
-        ComboSede.Text = ComboSede.SelectedItem.ToString
+        ComboSede.Text = ComboSede.GetItemText(ComboSede.SelectedItem)
 
         ' The administrative office follows the chosen office only while none has been picked yet.
         ' An existing choice is kept.
@@ -79,7 +79,7 @@ Partial Class TransfersProjToOngCor
             Exit Sub
         End If
         C_SedeAmm = ComboSedeAmm.SelectedValue
-        ComboSedeAmm.Text = ComboSedeAmm.SelectedItem.ToString
+        ComboSedeAmm.Text = ComboSedeAmm.GetItemText(ComboSedeAmm.SelectedItem)
         Visualizza()
         DataCombo1.Focus()
     End Sub
@@ -111,7 +111,7 @@ Partial Class TransfersProjToOngCor
             Exit Sub
         End If
         C_SedeAmm1 = ComboSedeAmm1.SelectedValue
-        ComboSedeAmm1.Text = ComboSedeAmm1.SelectedItem.ToString
+        ComboSedeAmm1.Text = ComboSedeAmm1.GetItemText(ComboSedeAmm1.SelectedItem)
         DataCombo2.Focus()
     End Sub
 
@@ -427,7 +427,7 @@ Errore:
             Exit Sub
         End If
         C_ValutaSC = DataCombo1.SelectedValue
-        DataCombo1.Text = DataCombo1.SelectedItem.ToString
+        DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem)
 
         ' The receiving currency description is refreshed only when both currencies have a value.
         ' Focus then moves to the amount.

@@ -132,6 +132,8 @@ Public Class TrasferimentiTests
     <Fact>
     Public Sub InvioFondiAllaSedeRegistraBancaEConto()
         Dim f = InvioFondi("15/03/2024")
+        ' The chosen project shows by its name, as a user sees the choice.
+        Assert.Equal("Pozzi Kenya", Controllo(f, "DcProgetto").Text)
         Dim messaggi = Clic(f, "Command1")
         Dim numero = Ultima()
         Assert.Contains(CStr(Azienda.Chiama("ModuleTraduzioni", "S_InfoRcdNr")) & numero, messaggi)
