@@ -95,7 +95,7 @@ Partial Friend Class I_GiroConto
         sql = "select * from partitadoppiaCollegate"
         rs.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         rs.AddNew()
-        rs.Fields("Form").Value = Left(Me.Name, 100)
+        rs.Fields("Form").Value = Strings.Left(Me.Name, 100)
 
         ' Every number starts at 0, so an empty text box leaves 0 in the link row;
         ' numerotransazione2 and numerotransazione3 always stay 0 here.
@@ -161,7 +161,7 @@ L2:
     Private Sub DC_Valuta_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DC_Valuta.SelectionChangeCommitted
         If DC_Valuta.SelectedValue Is Nothing Then Exit Sub
         C_Valuta = DC_Valuta.SelectedValue
-        DC_Valuta.Text = DC_Valuta.SelectedItem.ToString
+        DC_Valuta.Text = DC_Valuta.GetItemText(DC_Valuta.SelectedItem)
         V_Valuta.Focus()
     End Sub
     Private Sub DC_Valuta_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DC_Valuta.Enter
