@@ -5,7 +5,6 @@ Imports ADODB
 Imports System
 Imports System.Data
 Imports System.Data.SqlClient
-Imports System.String
 imports VB = Microsoft.VisualBasic
 Imports System.IO
 Imports System.Drawing

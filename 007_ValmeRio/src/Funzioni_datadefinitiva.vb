@@ -409,7 +409,7 @@ Module Funzioni_datadefinitiva
 
     End Function
 
-    Public Function ControllaDate(ByRef data As Date, ByRef data_report As Date, ByRef C_progetto1 As Double, ByRef C_Sede As Double) As Boolean
+    Public Function ControllaDate(ByRef data As Date, ByRef data_report As Date, ByRef C_progetto1 As Double, Optional ByRef C_Sede As Double = 0) As Boolean
 
         ControllaDate = True
         If IsNothing.isNt(data) Then ControllaDate = False : Exit Function

@@ -2,7 +2,7 @@ Partial Class GestioneAcquisti_14
 	Inherits System.Windows.Forms.Form
 	Public WithEvents DCSedeAmm As System.Windows.Forms.ComboBox
 	Private Sub DcProgetto_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DCProgetto.SelectionChangeCommitted
-		If IsNothing(DCProgetto.SelectedValue) Then
+		If Information.IsNothing(DCProgetto.SelectedValue) Then
 			Exit Sub
 		End If
 		Cd_Progetto = DCProgetto.SelectedValue
@@ -76,7 +76,7 @@ Partial Class GestioneAcquisti_14
 		End If
 	End Sub
 	Private Sub DCSede_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DCSede.SelectionChangeCommitted
-		If IsNothing(DCSede.SelectedValue) Then
+		If Information.IsNothing(DCSede.SelectedValue) Then
 			Exit Sub
 		End If
 		C_SedeCompetenza = DCSede.SelectedValue
@@ -153,7 +153,7 @@ Partial Class GestioneAcquisti_14
 		End If
 	End Sub
 	Private Sub DCSedeAmm_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DCSedeAmm.SelectionChangeCommitted
-		If IsNothing(DCSedeAmm.SelectedValue) Then
+		If Information.IsNothing(DCSedeAmm.SelectedValue) Then
 			Exit Sub
 		End If
 		C_SedeAmm = DCSedeAmm.SelectedValue

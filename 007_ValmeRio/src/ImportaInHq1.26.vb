@@ -4,6 +4,7 @@ Imports System.Data.OleDb
 Imports System.Data.SqlClient
 Imports System.Data.Sql
 Imports System.Management
+Imports ADODB.LockTypeEnum
 
 Partial Module ImportaInHq1
 

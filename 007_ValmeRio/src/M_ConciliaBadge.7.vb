@@ -50,7 +50,7 @@ Partial Friend Class M_ConciliaBadge
                 sql = "select * from partitadoppiaCollegate"
                 .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                 .AddNew()
-                .Fields("Form").Value = Left(Me.Name, 100)
+                .Fields("Form").Value = Strings.Left(Me.Name, 100)
                 ' All four numbers start at 0, so none is left unset. Only numerotransazione and
                 ' numerotransazione1 are then overwritten with N_Storno and iii when IsNt rejects
                 ' them.

@@ -175,7 +175,7 @@ Partial Friend Class Correzione_contabilità
     ''' </summary>
     Private Sub DataCombo1_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataCombo1.Enter
         If IsNt(C_Sede) Then
-            C_Sede = Id_SedeGlobale()
+            C_Sede = Id_SedeGlobale
             DataCombo1.Text = CaricaValore("elencosedi", "città", "idsede", C_Sede)
         End If
         With DataCombo1
