@@ -166,7 +166,7 @@ Errore:
         Resume Esci
     End Sub
 
-    Private Sub ACommand12_Click(eventSender As System.Object, eventArgs As System.EventArgs)
+    Private Sub ACommand12_Click(eventSender As System.Object, eventArgs As System.EventArgs) Handles Button5.Click
         ' Opening any rate-application screen requires AB_Inserisci.
         If Not AB_Inserisci Then
             MsgBox(S_NonAutorizzato())
@@ -223,6 +223,78 @@ Errore:
         End If
         Me.Cursor = System.Windows.Forms.Cursors.AppStarting
         Dim frm As String = "CambiApplicaInforEuroStati"
+        LoadForm(frm, True)
+        Me.Hide()
+        Me.Cursor = System.Windows.Forms.Cursors.Default
+    End Sub
+
+    Private Sub ACommand2_Click(eventSender As System.Object, eventArgs As System.EventArgs) Handles ACommand2.Click
+        If Not AB_Inserisci Then
+            MsgBox(S_NonAutorizzato())
+            Exit Sub
+        End If
+        Me.Cursor = System.Windows.Forms.Cursors.AppStarting
+        Dim frm As String = "Cambi_applica"
+        LoadForm(frm, True)
+        Me.Hide()
+        Me.Cursor = System.Windows.Forms.Cursors.Default
+    End Sub
+
+    Private Sub ACommand7_Click(eventSender As System.Object, eventArgs As System.EventArgs) Handles ACommand7.Click
+        If Not AB_Inserisci Then
+            MsgBox(S_NonAutorizzato())
+            Exit Sub
+        End If
+        Me.Cursor = System.Windows.Forms.Cursors.AppStarting
+        Dim frm As String = "Cambi_ApplicaInforEuro"
+        LoadForm(frm, True)
+        Me.Hide()
+        Me.Cursor = System.Windows.Forms.Cursors.Default
+    End Sub
+
+    Private Sub ACommand8_Click(eventSender As System.Object, eventArgs As System.EventArgs) Handles ACommand8.Click
+        If Not AB_Inserisci Then
+            MsgBox(S_NonAutorizzato())
+            Exit Sub
+        End If
+        Me.Cursor = System.Windows.Forms.Cursors.AppStarting
+        Dim frm As String = "Cambi_ApplicaMediaInforEuro"
+        LoadForm(frm, True)
+        Me.Hide()
+        Me.Cursor = System.Windows.Forms.Cursors.Default
+    End Sub
+
+    Private Sub ACommand9_Click(eventSender As System.Object, eventArgs As System.EventArgs) Handles ACommand9.Click
+        If Not AB_Inserisci Then
+            MsgBox(S_NonAutorizzato())
+            Exit Sub
+        End If
+        Me.Cursor = System.Windows.Forms.Cursors.AppStarting
+        Dim frm As String = "CambiApplicaUicStati"
+        LoadForm(frm, True)
+        Me.Hide()
+        Me.Cursor = System.Windows.Forms.Cursors.Default
+    End Sub
+
+    Private Sub Button13_Click(eventSender As System.Object, eventArgs As System.EventArgs) Handles Button13.Click
+        If Not AB_Inserisci Then
+            MsgBox(S_NonAutorizzato())
+            Exit Sub
+        End If
+        Me.Cursor = System.Windows.Forms.Cursors.AppStarting
+        Dim frm As String = "CambiReportApplica"
+        LoadForm(frm, True)
+        Me.Hide()
+        Me.Cursor = System.Windows.Forms.Cursors.Default
+    End Sub
+
+    Private Sub Button1_Click(eventSender As System.Object, eventArgs As System.EventArgs) Handles Button1.Click
+        If Not AB_Inserisci Then
+            MsgBox(S_NonAutorizzato())
+            Exit Sub
+        End If
+        Me.Cursor = System.Windows.Forms.Cursors.AppStarting
+        Dim frm As String = "CambiaIsoValuta"
         LoadForm(frm, True)
         Me.Hide()
         Me.Cursor = System.Windows.Forms.Cursors.Default

@@ -163,4 +163,14 @@ MyError:
         ' The form is hidden, not closed, so its fields keep their values.
         Me.Hide()
     End Sub
+    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
+        Dim Frmname As String = "Cambi_ApplicaInforEuroFree"
+        LoadForm(Frmname, True)
+        Me.Hide()
+    End Sub
+    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
+        Dim Frmname As String = "Cambi_ApplicaUICFree"
+        LoadForm(Frmname, True)
+        Me.Hide()
+    End Sub
 End Class
