@@ -87,7 +87,7 @@ Partial Friend Class Avvio_Cambi
 	End Sub
 	
 	
-	Private Sub Command14_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Button4.Click
+	Private Sub Command14_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
 		If AB_Inserisci = False Then
 			MsgBox(S_NonAutorizzato)
 			Exit Sub

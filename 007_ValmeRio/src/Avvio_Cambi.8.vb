@@ -173,4 +173,18 @@ MyError:
         LoadForm(Frmname, True)
         Me.Hide()
     End Sub
+    Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
+        ' The fixed rates of the projects come from an Excel sheet into the Cambifissi table.
+        If AB_Inserisci = False Then
+            MsgBox(S_NonAutorizzato)
+            Exit Sub
+        End If
+        OpenFileDialog1.Filter = "Excel files | *.xlsx"
+        If OpenFileDialog1.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then
+            Exit Sub
+        End If
+        Me.Cursor = System.Windows.Forms.Cursors.AppStarting
+        ImportaCambiAValuta(OpenFileDialog1.FileName)
+        Me.Cursor = System.Windows.Forms.Cursors.Default
+    End Sub
 End Class
