@@ -81,4 +81,43 @@ Public Class CambiTests
         Assert.Contains(CStr(Azienda.Chiama("ModuleTraduzioni", "S_WrongDate")), messaggi)
         Assert.Equal(1004, Valuta(9002))
     End Sub
+
+    <Fact>
+    Public Sub IlCambioFissoAValutaSiImportaDaUnFoglioExcel()
+        Dim foglio = IO.Path.GetFullPath("CambiFissi.xlsx")
+        Using libro As New ClosedXML.Excel.XLWorkbook()
+            Dim righe = libro.Worksheets.Add("Cambi")
+            righe.Cell(1, 1).Value = "Progetto"
+            righe.Cell(2, 1).Value = "Pozzi Kenya"
+            righe.Cell(2, 2).Value = "Euro"
+            righe.Cell(2, 3).Value = "KES"
+            righe.Cell(2, 5).Value = New Date(2024, 1, 1)
+            righe.Cell(2, 6).Value = New Date(2024, 12, 31)
+            righe.Cell(2, 7).Value = 140
+            libro.SaveAs(foglio)
+        End Using
+        Dim f = Apri("Avvio_Cambi")
+        ' The user picks the sheet in the form's file dialog and presses Open.
+        Dim campi = BindingFlags.NonPublic Or BindingFlags.Instance
+        Dim dialogo = CType(f.GetType().GetProperty("OpenFileDialog1", campi).GetValue(f), FileDialog)
+        Dim t As New Timer With {.Interval = 300}
+        AddHandler t.Tick, Sub()
+                               Dim finestra = CType(GetType(FileDialog).GetField("form", campi).GetValue(dialogo), Form)
+                               If finestra Is Nothing OrElse Not finestra.Visible Then Return
+                               CType(GetType(FileDialog).GetField("fileNameComboBox", campi).GetValue(dialogo), ComboBox).Text = foglio
+                               GetType(FileDialog).GetMethod("OnClickOpenSaveButton", campi).Invoke(dialogo, {dialogo, EventArgs.Empty})
+                           End Sub
+        t.Start()
+        Try
+            Clic(f, "Button4")
+        Finally
+            t.Stop()
+            t.Dispose()
+        End Try
+        Dim cambio = Azienda.Sql(Ditta.Db, "select IdSede, IdValuta, IdValutaReport, Tasso, Inizio from Cambifissi where IdProgetto = 10000002")
+        Assert.Equal(1, cambio.Rows.Count)
+        Assert.Equal({2, 1002, 1001}, {CInt(cambio.Rows(0)(0)), CInt(cambio.Rows(0)(1)), CInt(cambio.Rows(0)(2))})
+        Assert.Equal(140D, CDec(cambio.Rows(0)(3)))
+        Assert.Equal(New Date(2024, 1, 1), CDate(cambio.Rows(0)(4)))
+    End Sub
 End Class
