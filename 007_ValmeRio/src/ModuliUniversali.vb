@@ -454,6 +454,10 @@ L0:
         Resume Next
 
     End Sub
+    Public Sub Keyboard_PRESS(ByVal KeyAscii As Integer)
+        ' Sends the key as if typed, to the control that has the focus.
+        System.Windows.Forms.SendKeys.Send(Chr(KeyAscii))
+    End Sub
     Public Sub EseguiSqlCommTmp(ByVal Stringa As String)
         On Error GoTo L0
         cn_temp.Execute(Stringa)

@@ -417,7 +417,7 @@ Partial Friend Class MovimentiFiltri_Pd
 
         DataGrid1.Visible = True
 
-        Calcola_totaliLoco()
+        Calcola_totali()
 
         Exit Sub
 ' The handler shows the error, saves the failing query text, and resumes at the next statement, so

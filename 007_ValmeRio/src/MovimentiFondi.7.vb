@@ -420,7 +420,7 @@ Partial Class MovimentiFondi
         Command03.CommandText = sql
         StringaExportDataGrid3 = Command03.CommandText
         Elenco3.Clear()
-        Dim myReader6 As OleDb.OleDbDataReader = Command03.ExecuteReader()
+        Dim myReader6 As SqlClient.SqlDataReader = Command03.ExecuteReader()
         Elenco3.Load(myReader6)
         Command03.Dispose()
         DataGridCBL3.InitializeLifetimeService()

@@ -39,7 +39,7 @@ Partial Friend Class PreparaMastriBI
                 sql = sql & vbCrLf & " )"
 
                 Dim CreadateBil As Integer
-                CreadateBil = EseguiSqlComm(sql)
+                EseguiSqlComm(sql)
                 TblInput3 = "select * from DateBilancio"
                 ' Cursor type 3 and lock type 3 are adOpenStatic and adLockOptimistic, which allow
                 ' the row to be edited and written back with Update.
