@@ -463,4 +463,94 @@ L0:
         If Not IsNothing.IsNt(C_Sede) Then Me.SedeEc.Text = Me.SedeEc.Text & " " & Me.DCSede.Text
     End Sub
 
+    ''' <summary>
+    ''' Opens the exchange-rate screen for the chosen project or office and period (as the closing
+    ''' form's Button13 does).
+    ''' </summary>
+    Private Sub Button13_Click(sender As Object, e As EventArgs) _
+        Handles Button13.Click
+        If Not IsNt(C_Progetto) Then Id_Progetto = C_Progetto
+        If Not IsNt(C_Sede) Then Id_sede = C_Sede
+        If Not IsNt(Id_Progetto) Then
+
+            TreatForms.LoadForm("CambiReportApplica", True)
+            CambiReportApplica.DataInizio.Text = DataInizio.Text
+            CambiReportApplica.DataFine.Text = DataFine.Text
+
+
+            Me.Hide()
+
+
+            Id_Progetto = 0
+            Id_sede = 0
+            Exit Sub
+        End If
+        If F_UsaUic() And Not IsNt(C_Sede) Then
+            TreatForms.LoadForm("CambiApplicaUicSedi", True)
+            CambiApplicaUicSedi.Datainizio.Text = DataInizio.Text
+            CambiApplicaUicSedi.Datafine.Text = DataFine.Text
+            Me.Hide()
+
+
+            Id_Progetto = 0
+            Id_sede = 0
+            Exit Sub
+        End If
+        If Not IsNt(C_Sede) Then
+            TreatForms.LoadForm("CambiApplicaInforEuroSedi", True)
+            CambiApplicaInforEuroSedi.Datainizio.Text = DataInizio.Text
+            CambiApplicaInforEuroSedi.Datafine.Text = DataFine.Text
+            Me.Hide()
+
+
+            Id_Progetto = 0
+            Id_sede = 0
+            Exit Sub
+        End If
+
+        If F_UsaUic() Then
+            TreatForms.LoadForm("Cambi_ApplicaUICFree", True)
+            Me.Hide()
+
+            Id_Progetto = 0
+            Id_sede = 0
+        Else
+            TreatForms.LoadForm("Cambi_ApplicaInforEuroFree", True)
+            Me.Hide()
+
+            Id_Progetto = 0
+            Id_sede = 0
+        End If
+
+    End Sub
+
+    Private Sub DataComboCee_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles DataComboCee.KeyUp
+
+        ' Delete without Shift clears the group together with its code and ledger, so no stale
+        ' C_idCodice or C_Mastro is left behind.
+        If e.KeyCode = Keys.Delete And e.Shift = 0 Then
+            C_idCodice = ""
+            C_Mastro = 0
+            C_GruppoCee = 0
+            DataComboCee.Text = ""
+        End If
+
+    End Sub
+
+    ''' <summary>
+    ''' A click on one of the view boxes (balances, analysis by badge) or on CheckTp shows the
+    ''' view the boxes now ask for, as Command2 does; a change of Check13 or CheckAICS shows its
+    ''' grid and column boxes as CheckAICS_Click does.
+    ''' </summary>
+    Private Sub Check13_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Check13.Click, CheckBoxAP.Click
+        Command2_Click(eventSender, eventArgs)
+    End Sub
+
+    Private Sub CheckTp_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CheckTp.CheckedChanged
+        If Me.Visible Then Command2_Click(eventSender, eventArgs)
+    End Sub
+
+    Private Sub Check13_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Check13.CheckStateChanged, CheckAICS.CheckStateChanged
+        CheckAICS_Click(eventSender, eventArgs)
+    End Sub
 End Class

@@ -236,4 +236,112 @@ Partial Class Movimenti_Ripartizione2
         End If
     End Sub
 
+    ''' <summary>
+    ''' Switches the form to the check view: one row per origin transaction and office, with the
+    ''' sums of its allocations (columns 4 to 7) beside the original amount (8 and 9), under the
+    ''' same filters as the other two views.
+    ''' </summary>
+    Private Sub RidimensionaControllo()
+        On Error Resume Next
+        DataGridContollo.Visible = True
+        Command1.Visible = True
+        DataGridDett.Visible = False
+        Button2.Visible = False
+        DataGridRiassunto.Visible = False
+        Button3.Visible = False
+
+        sql = "SELECT"
+        sql = sql & vbCrLf & " PartitaDoppiaRipartizioni.NumeroTransazioneOrigine,"
+        sql = sql & vbCrLf & " elencosedi_1.Città AS SedeOrigine,"
+        sql = sql & vbCrLf & " MIN(partitadoppia.DataTransazione) AS DataTransazione,"
+        sql = sql & vbCrLf & " valute.descrizione,"
+        sql = sql & vbCrLf & " SUM(partitadoppia.ImportoDepositi) AS Dare,"
+        sql = sql & vbCrLf & " SUM(partitadoppia.ImportoPrelievi) AS Avere,"
+        sql = sql & vbCrLf & " SUM(partitadoppia.EuroDepositi) AS DareEuro,"
+        sql = sql & vbCrLf & " SUM(partitadoppia.EuroPrelievi) AS AvereEuro,"
+        sql = sql & vbCrLf & "     (SELECT     SUM(Importodepositi - importoprelievi) AS Saldo"
+        sql = sql & vbCrLf & "       FROM          partitadoppia P INNER JOIN"
+        sql = sql & vbCrLf & "        conti C ON C.idconto = p.idconto"
+        sql = sql & vbCrLf & "       WHERE      P.numerotransazione = PartitaDoppiaRipartizioni.numerotransazioneorigine AND p.idsede = PartitaDoppiaRipartizioni.idsedeorigine and "
+        sql = sql & vbCrLf & "        (c.idmastro = 1 OR"
+        sql = sql & vbCrLf & "        c.idmastro = 4)) AS ImportoOriginale,"
+        sql = sql & vbCrLf & "     (SELECT     SUM(eurodepositi - europrelievi) AS Saldo"
+        sql = sql & vbCrLf & "       FROM          partitadoppia P INNER JOIN"
+        sql = sql & vbCrLf & "        conti C ON C.idconto = p.idconto"
+        sql = sql & vbCrLf & "       WHERE      P.numerotransazione = PartitaDoppiaRipartizioni.numerotransazioneorigine AND p.idsede = PartitaDoppiaRipartizioni.idsedeorigine and "
+        sql = sql & vbCrLf & "        (c.idmastro = 1 OR"
+        sql = sql & vbCrLf & "        c.idmastro = 4)) AS EuroOriginale,"
+        sql = sql & vbCrLf & " PartitaDoppiaRipartizioni.IdSedeOrigine"
+        sql = sql & vbCrLf & " FROM "
+        sql = sql & vbCrLf & " PartitaDoppiaRipartizioni"
+        sql = sql & vbCrLf & " INNER JOIN partitadoppia ON PartitaDoppiaRipartizioni.NumeroTransazione = partitadoppia.NumeroTransazione and "
+        sql = sql & vbCrLf & " PartitaDoppiaRipartizioni.idsede = partitadoppia.idsede"
+        sql = sql & vbCrLf & " INNER JOIN conti ON conti.Idconto = partitadoppia.Idconto"
+        sql = sql & vbCrLf & " INNER JOIN elencosedi elencosedi_1 ON PartitaDoppiaRipartizioni.IdSedeOrigine = elencosedi_1.IdSede"
+        sql = sql & vbCrLf & " INNER JOIN valute ON partitadoppia.IdValuta = valute.Id"
+        sql = sql & vbCrLf & " Where "
+        sql = sql & vbCrLf & "    (conti.idmastro = 1 OR  conti.idmastro = 4)"
+        If Not IsNt(Numerotransazione.Text) Then
+            sql = sql & vbCrLf & "  and PartitaDoppiaRipartizioni.NumeroTransazioneOrigine=" & Val(Numerotransazione.Text)
+        End If
+        If Not IsNt(C_Sede) Then
+            sql = sql & vbCrLf & "  and PartitaDoppiaRipartizioni.idsedeorigine=" & C_Sede
+        End If
+        If Not IsNt(DataInizio.Text) Then
+            sql = sql & vbCrLf & " and partitadoppia.DataTransazione >= " & StringaData(CDate(DataInizio.Text))
+        End If
+        If Not IsNt(DataFine.Text) Then
+            sql = sql & vbCrLf & " and partitadoppia.DataTransazione <= " & StringaData(CDate(DataFine.Text))
+        End If
+        If Not IsNt(C_Valuta) Then
+            sql = sql & vbCrLf & " and  partitadoppia.idValuta = " & C_Valuta
+        End If
+        If Not IsNt(C_Progetto) Then
+            sql = sql & vbCrLf & " and  partitadoppia.idprogettorendiconto = " & C_Progetto
+        End If
+        sql = sql & vbCrLf & " Group By"
+        sql = sql & vbCrLf & " PartitaDoppiaRipartizioni.NumeroTransazioneOrigine,"
+        sql = sql & vbCrLf & " elencosedi_1.Città,"
+        sql = sql & vbCrLf & " valute.descrizione,"
+        sql = sql & vbCrLf & " PartitaDoppiaRipartizioni.IdSedeOrigine"
+        sql = sql & vbCrLf & " Order By"
+        sql = sql & vbCrLf & " PartitaDoppiaRipartizioni.NumeroTransazioneOrigine,"
+        sql = sql & vbCrLf & " PartitaDoppiaRipartizioni.IdSedeOrigine"
+        Apri_Cs()
+        Elenco = New DataTable
+        Command = cs.CreateCommand
+        Command.CommandText = sql
+        StringaExportDataGrid1 = Command.CommandText
+        Elenco.Load(Command.ExecuteReader())
+        Command.Dispose()
+        DataGridContollo.ReadOnly = False
+        DataGridContollo.DataSource = New BindingSource(Elenco, Nothing)
+        For Each column As DataGridViewColumn In DataGridContollo.Columns
+            column.HeaderCell = New DataGridViewAutoFilterColumnHeaderCell(column.HeaderCell)
+            column.DefaultCellStyle.Font = New Font("Microsoft Sans Serif", 10.2, GraphicsUnit.Pixel)
+        Next
+        DataGridContollo.RowTemplate.Height = 19
+        Cs_close(cs, Command)
+        DataGridContollo.ReadOnly = True
+        DataGridContollo.Columns(4).HeaderText = "Dare in Valuta"
+        DataGridContollo.Columns(5).HeaderText = "Avere in Valuta"
+        DataGridContollo.Columns(6).HeaderText = "Dare in €"
+        DataGridContollo.Columns(7).HeaderText = "Avere in €"
+        DataGridContollo.Columns(8).HeaderText = "Originale"
+        DataGridContollo.Columns(9).HeaderText = "Originale €"
+        DataGridContollo.Columns(10).Visible = False
+        For i = 4 To 9
+            DataGridContollo.Columns(i).DefaultCellStyle.Format = "#,##0.00"
+            DataGridContollo.Columns(i).Width = 100
+            DataGridContollo.Columns(i).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
+        Next
+        TraduciFormDataGrid_movimenti_Ripartizione2()
+        Calcola_totaliControllo()
+        If Not IsNt(PosDgv1) Then
+            DataGridContollo.FirstDisplayedScrollingRowIndex = PosStart1
+            DataGridContollo.Rows(0).Selected = False
+            DataGridContollo.Rows(PosDgv1).Selected = True
+        End If
+    End Sub
+
 End Class
