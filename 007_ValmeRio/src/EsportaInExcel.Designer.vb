@@ -127,7 +127,7 @@ Partial Class EsportaInExcel
         Me.Check8 = New CheckBox() With {.Name = "Check8", .Location = New Point(260, 40), .Size = New Size(150, 17), .Text = "Check8"}
         Me.Check9 = New CheckBox() With {.Name = "Check9", .Location = New Point(510, 40), .Size = New Size(150, 17), .Text = "Check9"}
         Me.Label21 = New Label() With {.Name = "Label21", .Location = New Point(760, 40), .Size = New Size(150, 17)}
-        Me.Command2 = New Button() With {.Name = "Command2", .Location = New Point(1010, 40), .Size = New Size(81, 40), .Text = "Command2"}
+        Me.Command2 = New Button() With {.Name = "Command2", .Location = New Point(1010, 40), .Size = New Size(81, 23), .Text = "Command2"}
         Me.Label6 = New Label() With {.Name = "Label6", .Location = New Point(10, 70), .Size = New Size(150, 17)}
         Me.Label8 = New Label() With {.Name = "Label8", .Location = New Point(260, 70), .Size = New Size(150, 17)}
         Me.Label11 = New Label() With {.Name = "Label11", .Location = New Point(510, 70), .Size = New Size(150, 17)}

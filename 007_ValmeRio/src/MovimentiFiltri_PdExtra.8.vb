@@ -318,7 +318,7 @@ saltoX1:
         DataGrid1.Rows(DataGrid1.FirstDisplayedScrollingRowIndex).Selected = False
         DataGrid1.Rows(PosDgv1).Selected = False
         DataGrid1.Rows(PosDgv1).Selected = True
-        Calcola_totaliLoco()
+        Calcola_totali()
         Exit Sub
 L1:
         MsgBox(Err.Description)
