@@ -107,7 +107,7 @@ Partial Friend Class MovimentiFiltri_Pd
 
         If Check10.CheckState = System.Windows.Forms.CheckState.Checked Then
             sql = sql & vbCrLf & ", Progetti.TitoloBreve as Progetto "
-            sql = sql & vbCrLf & ", Progetti1.TitoloBreve as [Pr Origine] "
+            sql = sql & vbCrLf & ", '' as [Pr Origine] "
         Else
             sql = sql & vbCrLf & ", '' as Progetto "
             sql = sql & vbCrLf & ", '' as [Pr Origine] "
@@ -168,10 +168,8 @@ Partial Friend Class MovimentiFiltri_Pd
         ' The movement table name comes from NomeContabilità and is concatenated in. Every other
         ' clause refers to it only through the alias P.
         sql = sql & vbCrLf & " INNER JOIN " & NomeContabilità & "  AS P  ON gruppicoge.IDGruppo = P.idgruppo"
-        ' P1 is the originating movement, reached through P.idorigine. The LEFT JOIN keeps
-        ' movements that have none. It feeds Progetti1, which becomes [Pr Origine] when Check10 is
-        ' ticked.
-        sql = sql & vbCrLf & " LEFT JOIN Partitadoppia  AS P1  ON P1.idtransazione = P.idorigine"
+        ' Partitadoppia has no idorigine (only partitadoppiaExtra does), so here [Pr Origine] stays
+        ' empty.
         If Check8.CheckState = System.Windows.Forms.CheckState.Checked Then
             ' The option joins for currency, projects and offices are INNER. Ticking Check8,
             ' Check10, Check11 or Check12 therefore also drops movements whose id has no match in
@@ -180,7 +178,6 @@ Partial Friend Class MovimentiFiltri_Pd
         End If
         If Check10.CheckState = System.Windows.Forms.CheckState.Checked Then
             sql = sql & vbCrLf & " INNER JOIN Progetti  ON P.IdProgettorendiconto = Progetti.ID "
-            sql = sql & vbCrLf & " LEFT JOIN Progetti as Progetti1  ON P1.IdProgettorendiconto = Progetti1.ID "
         End If
         If Check11.CheckState = System.Windows.Forms.CheckState.Checked Or IsNt(C_SedeCompetenza) = False Then
             sql = sql & vbCrLf & " INNER JOIN ElencoSedi AS EE ON P.IdSedecompetenza = EE.IdSede "
@@ -309,11 +306,9 @@ Partial Friend Class MovimentiFiltri_Pd
         If Check10.CheckState = System.Windows.Forms.CheckState.Checked Then
             If Len(GroupBy) > Lunghezza Then
                 GroupBy = GroupBy & vbCrLf & ", Progetti.TitoloBreve "
-                GroupBy = GroupBy & vbCrLf & ", Progetti1.TitoloBreve "
 
             Else
                 GroupBy = GroupBy & vbCrLf & " Progetti.TitoloBreve "
-                GroupBy = GroupBy & vbCrLf & ", Progetti1.TitoloBreve "
 
             End If
         End If
