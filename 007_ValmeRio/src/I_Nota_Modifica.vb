@@ -412,7 +412,7 @@ UscitaModifiche:
         If (KeyCode = System.Windows.Forms.Keys.Down Or KeyCode = System.Windows.Forms.Keys.F3) And (Shift = 0) Then
             ' Tab characters are stripped from the multiline text, and focus moves to the project
             ' only when some text remains.
-            Articolo.Text = Replace(Articolo.Text, Chr(vbKeyTab), "")
+            Articolo.Text = Replace(Articolo.Text, vbTab, "")
             If Not IsNothing.IsNt(Articolo.Text) Then
                 DcProgetto.Focus()
             End If

@@ -387,7 +387,7 @@ Partial Friend Class S_Partita_doppia_Dare
 
             Ripeti = True
             Id_Fornitore = 0
-            LoadForm("anagrafica", vero)
+            LoadForm("anagrafica", True)
 
             Me.Hide()
         Else
@@ -526,7 +526,7 @@ Partial Friend Class S_Partita_doppia_Dare
             Command1.Focus()
         Else
 
-            DataCombo3.Enabled = vero
+            DataCombo3.Enabled = True
             DataCombo3.Focus()
         End If
 
@@ -806,7 +806,7 @@ Partial Friend Class S_Partita_doppia_Dare
         ' Set before LoadForm, so the project id is already in the hidden box when
         ' S_Partitadoppia_A loads.
         passaggio.Text = C_progetto_2
-        LoadForm("S_Partitadoppia_A", vero)
+        LoadForm("S_Partitadoppia_A", True)
 
 
         S_Partitadoppia_A.DcProgetto.Text = DcProgetto.Text
