@@ -13,11 +13,11 @@ Partial Friend Class I_PD
 
         If Not IsNt(PD_ContoCp) Then
             If Not IsNt(PD_Contatto) Then
-                ICPSaldo1.Text = FormatNumber(GestisciBudgetTmp.Speso_budget(PD_Contatto), 2)
+                ICPSaldo1.Text = FormatNumber(GestisciBudgetTmp.Speso_budget(PD_Contatto, 0, 0), 2)
             Else
                 ' The first argument is left out, so the budget is looked up by PD_ContoCp and
                 ' PD_ProgR instead of by contact.
-                ICPSaldo1.Text = FormatNumber(GestisciBudgetTmp.Speso_budget(, PD_ContoCp, PD_ProgR), 2)
+                ICPSaldo1.Text = FormatNumber(GestisciBudgetTmp.Speso_budget(0, PD_ContoCp, PD_ProgR), 2)
             End If
         End If
 
@@ -44,9 +44,9 @@ Partial Friend Class I_PD
                 ICPDCBItem.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", PD_Conto)
                 If Not IsNt(PD_Conto) Then
                     If Not IsNt(PD_Contatto) Then
-                        ICPSaldo1.Text = FormatNumber(GestisciBudgetTmp.Speso_budget(PD_Contatto), 2)
+                        ICPSaldo1.Text = FormatNumber(GestisciBudgetTmp.Speso_budget(PD_Contatto, 0, 0), 2)
                     Else
-                        ICPSaldo1.Text = FormatNumber(GestisciBudgetTmp.Speso_budget(, PD_ContoCp, PD_ProgR), 2)
+                        ICPSaldo1.Text = FormatNumber(GestisciBudgetTmp.Speso_budget(0, PD_ContoCp, PD_ProgR), 2)
                     End If
                 End If
                 Exit Sub

@@ -182,7 +182,7 @@ Partial Module I_PD_Adj
         EseguiSqlComm(sql)
         i = -1
         With rrcd1
-            .Open("select * FROM BustePagaIrpef" & NomePc, cn, adOpenKeyset, adLockPessimistic)
+            .Open("select * FROM BustePagaIrpef" & NomePc, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             ' One placeholder row per IRPEF account slot, matching PD_IPDC_Irpef0 to
             ' PD_IPDC_Irpef7. On the freshly created table the identity column numbers them 1 to
             ' 8.

@@ -63,7 +63,7 @@ Partial Module I_PD_Contab
                 End If
                 If IsNt(PD_ProgR) = False Then
                     BPLRegistraStipendi()
-                    Scritto = BPLAggiornaTabelleBuste()
+                    BPLAggiornaTabelleBuste()
                 Else
 erroreconto:        MsgBox(S_NonCompleto())
                     BPLErrore_Dati = True

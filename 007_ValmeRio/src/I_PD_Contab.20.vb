@@ -61,7 +61,7 @@ Partial Module I_PD_Contab
 
 
         rrcd4.Fields("importoprelievi").Value = 0
-        rrcd4.Fields("eurodepositi").Value = Math.Round(I_PD.TRPNetTransferred.Text, 2)
+        rrcd4.Fields("eurodepositi").Value = Math.Round(CDbl(I_PD.TRPNetTransferred.Text), 2)
         rrcd4.Fields("europrelievi").Value = 0
         rrcd4.Fields("IdValuta").Value = PD_Val
 
@@ -266,7 +266,7 @@ Partial Module I_PD_Contab
             ' The euro charge is the gross amount less the rounded net amount, so the euro figures
             ' across the rows add up exactly. For example, gross 1000.00 and net 984.996 give a
             ' net of 985.00 and a charge of 15.00.
-            rrcd4.Fields("eurodepositi").Value = Math.Round(I_PD.TRPGrossTransferred.Text - Math.Round(I_PD.TRPNetTransferred.Text, 2), 2)
+            rrcd4.Fields("eurodepositi").Value = Math.Round(I_PD.TRPGrossTransferred.Text - Math.Round(CDbl(I_PD.TRPNetTransferred.Text), 2), 2)
 
             rrcd4.Fields("idprogettorendiconto").Value = PD_ProgR
             rrcd4.Fields("IdSedeCompetenza").Value = PD_SedeCom
@@ -343,7 +343,7 @@ Partial Module I_PD_Contab
                 rrcd4.Fields("importodepositi").Value = I_PD.TRPAmountInCurr.Text - I_PD.TRPTransfersChargeVal.Text + 0
             End If
             rrcd4.Fields("importoprelievi").Value = 0
-            rrcd4.Fields("eurodepositi").Value = Math.Round(I_PD.TRPNetTransferred.Text, 2)
+            rrcd4.Fields("eurodepositi").Value = Math.Round(CDbl(I_PD.TRPNetTransferred.Text), 2)
             rrcd4.Fields("europrelievi").Value = 0
 
             rrcd4.Fields("IdValuta").Value = PD_Val
@@ -435,7 +435,7 @@ Partial Module I_PD_Contab
                 ' both rows of the pair stay equal.
                 rrcd4.Fields("importoprelievi").Value = I_PD.TRPAmountInCurr.Text - I_PD.TRPTransfersChargeVal.Text + 0
             End If
-            rrcd4.Fields("europrelievi").Value = Math.Round(I_PD.TRPNetTransferred.Text, 2)
+            rrcd4.Fields("europrelievi").Value = Math.Round(CDbl(I_PD.TRPNetTransferred.Text), 2)
 
 
             If rrcd4.Fields("importoprelievi").Value < 0 Then

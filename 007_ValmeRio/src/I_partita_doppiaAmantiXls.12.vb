@@ -88,7 +88,7 @@ Partial Friend Class I_partita_doppiaAmantiXls
                         ' Spending by supplier takes precedence. Spending by account and project
                         ' is used only when there is no supplier.
                         If Not IsNt(C_fornitore) Then
-                            Saldo1.Text = FormatNumber(Speso_budget(C_fornitore), 2)
+                            Saldo1.Text = FormatNumber(Speso_budget(C_fornitore, 0, 0), 2)
                         ElseIf Not IsNt(C_Progetto) Then
                             Saldo1.Text = FormatNumber(Speso_budget(0,
                                                                     C_Conto,

@@ -87,7 +87,7 @@ Partial Friend Class I_partita_doppia_ConValuta
     ''' DataGrid2 is a DataGridView, so its API is the DataGridView one (Rows, Columns,
     ''' CurrentCell).
     ''' </summary>
-    Private WithEvents DataGrid2 As System.Windows.Forms.DataGridView
+    Public WithEvents DataGrid2 As System.Windows.Forms.DataGridView
     Private WithEvents Panel1 As System.Windows.Forms.Panel
     Private WithEvents NrPr As System.Windows.Forms.TextBox
     Private WithEvents Label32 As System.Windows.Forms.Label
