@@ -1,0 +1,124 @@
+Imports System.Windows.Forms
+Imports Xunit
+
+''' <summary>
+''' The journal-entry forms of 007 on a company made on the stand-in: an account diversion
+''' (I_Giroconto, as I_partita_doppia_ConValuta's "Account diversion" opens it) and its correction
+''' (I_GirocontoCorr, as Correggi_Contabilità opens it for a ledger row).
+''' </summary>
+Public Class IpdTests
+    Implements IClassFixture(Of Azienda), IDisposable
+
+    Private ReadOnly Ditta As Azienda
+
+    Public Sub New(ditta As Azienda)
+        Me.Ditta = ditta
+        Azienda.Campo("ApriDbSede", "NomeUserNpw") = ""
+        Azienda.Campo("ApriDbSede", "NomePc") = Environment.MachineName.Split("."c)(0)
+        Azienda.ModaliChiuse(Sub() Azienda.Chiama("ApriDbSede", "Apri_Sede", ditta.Id))
+        Azienda.Chiama("Identificasede", "IdSedeGlobal")
+        Azienda.Campo("AbilitazioneUtente", "AB_Inserisci") = True
+        If Azienda.Sql(ditta.Db, "select * from conti").Rows.Count = 0 Then
+            Azienda.Sql(ditta.Db, "insert into progetti (ID, TitoloBreve, Chiuso, IdSede, IdDataBilancio) values (10000001, @p0, 0, 1, @p1)", "Sede", New Date(2023, 12, 31))
+            Azienda.Sql(ditta.Db, "insert into elencosedi (IdSede, Città) values (1, @p0)", "Roma")
+            Azienda.Sql(ditta.Db, "insert into valute (Id, Descrizione, IdSede) values (1001, @p0, 1)", "EUR")
+            Azienda.Sql(ditta.Db, "insert into gruppicoge (category, BudgetItem, Dettagli) values (@p0, @p1, @p2)", "A", "01.01", "Banche")
+            Dim gruppo = Azienda.Sql(ditta.Db, "select max(IdGruppo) from gruppicoge").Rows(0)(0)
+            For Each conto In {New Object() {101, "Banca"}, New Object() {102, "Cassa"}, New Object() {900, "Transitorio"}, New Object() {901, "Transitorio euro"}}
+                Azienda.Sql(ditta.Db, "insert into conti (IdConto, NomeConto, ContoReport, IdProgetto, IdGruppoCoge, IdMastro) values (@p0, @p1, @p2, 10000001, @p3, 1)", conto(0), conto(1), "0" & conto(0), gruppo)
+            Next
+            Azienda.Sql(ditta.Db, "insert into TabellaContiUtili (ID, IDConto, Description) values (16, 900, @p0)", "Transitorio")
+            Azienda.Sql(ditta.Db, "insert into TabellaContiUtiliTransfersHq (id, IDConto, Description) values (10, 901, @p0)", "Transitorio euro")
+            ' The views that the schedules' update reads.
+            Azienda.ModaliChiuse(Sub() Azienda.Chiama("CreaViewes_14", "CreaTutte"))
+        End If
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Azienda.ChiudiForm()
+    End Sub
+
+    Private Shared Sub Scegli(f As Form, nome As String, valore As Object)
+        Dim combo = CType(f.Controls.Find(nome, True)(0), ComboBox)
+        combo.SelectedValue = valore
+        Azienda.Evento(combo, "OnSelectionChangeCommitted", EventArgs.Empty)
+    End Sub
+
+    Private Shared Function Clic(f As Form, pulsante As String) As List(Of String)
+        Return Azienda.ModaliChiuse(Sub() CType(f.Controls.Find(pulsante, True)(0), Button).PerformClick())
+    End Function
+
+    ''' <summary>The euro amount typed and confirmed with Enter (in euro it is the currency amount too).</summary>
+    Private Shared Sub Importo(f As Form, euro As String)
+        Dim campo = f.Controls.Find("V_Euro", True)(0)
+        campo.Text = euro
+        Azienda.Evento(campo, "OnKeyPress", New KeyPressEventArgs(ChrW(13)))
+    End Sub
+
+    ''' <summary>The rows of a transaction as "conto:dare-avere", by account.</summary>
+    Private Function Movimenti(numero As Integer) As String
+        Return String.Join(" ", Azienda.Sql(Ditta.Db, "select idconto, eurodepositi, europrelievi from partitadoppia where numerotransazione = @p0 order by idconto", numero).Rows.Cast(Of DataRow).Select(Function(r) r(0) & ":" & CDec(r(1)).ToString("0") & "-" & CDec(r(2)).ToString("0")))
+    End Function
+
+    ''' <summary>A diversion of 100 euro from the bank to the cash, entered on I_Giroconto.</summary>
+    Private Function Giroconto(Optional data As String = "15/03/2024") As List(Of String)
+        Azienda.ModaliChiuse(Sub() Azienda.Chiama("TreatForms", "LoadForm", "I_Giroconto", True))
+        Assert.True(Azienda.Visibile("I_GiroConto"))
+        Dim f = Azienda.Maschera("I_GiroConto")
+        f.Controls.Find("Iddate", True)(0).Text = data
+        Scegli(f, "DcProgetto", 10000001)
+        Scegli(f, "ComboSede", 1)
+        Scegli(f, "DCDebito", 101)
+        Scegli(f, "DcProgetto1", 10000001)
+        Scegli(f, "ComboSede1", 1)
+        Scegli(f, "DcCredito", 102)
+        Scegli(f, "DC_Valuta", 1001)
+        Importo(f, "100")
+        f.Controls.Find("Descrizione", True)(0).Text = "Giroconto cassa"
+        Return Clic(f, "Command1")
+    End Function
+
+    <Fact>
+    Public Sub UnGirocontoSiRegistraESiCorreggeDallaSuaMaschera()
+        Dim messaggi = Giroconto()
+        Dim legame = Azienda.Sql(Ditta.Db, "select numerotransazione, numerotransazione1, form from partitadoppiaCollegate order by numerotransazione desc")
+        Assert.True(legame.Rows.Count > 0, String.Join("|", messaggi))
+        Dim debito = CInt(legame.Rows(0)(0)), credito = CInt(legame.Rows(0)(1))
+        Assert.Equal("101:100-0 901:0-100", Movimenti(debito))
+        Assert.Equal("102:0-100 901:100-0", Movimenti(credito))
+        ' The ledger row of the diversion chosen for correction.
+        Azienda.Campo("VariabiliComuni", "N_transizione") = debito
+        Azienda.Campo("VariabiliComuni", "Sede_Passaggio") = 1
+        messaggi = Azienda.ModaliChiuse(Sub() Azienda.Chiama("ChiamaCorrezioneContabilità", "Correggi_Contabilità"))
+        Assert.True(Azienda.Visibile("I_GiroContoCorr"), String.Join("|", messaggi))
+        Dim f = Azienda.Maschera("I_GiroContoCorr")
+        Assert.Equal("Giroconto cassa", f.Controls.Find("Descrizione", True)(0).Text)
+        Importo(f, "80")
+        Clic(f, "Command1")
+        Assert.Equal("101:80-0 901:0-80", Movimenti(debito))
+        Assert.Equal("102:0-80 901:80-0", Movimenti(credito))
+        Assert.False(Azienda.Visibile("I_GiroContoCorr"))
+    End Sub
+
+    <Fact>
+    Public Sub UnGirocontoNelPeriodoChiusoNonSiRegistra()
+        Dim prima = Azienda.Sql(Ditta.Db, "select count(*) from partitadoppia").Rows(0)(0)
+        Dim messaggi = Giroconto("15/06/2023")
+        Assert.Contains(CStr(Azienda.Chiama("ModuleTraduzioni", "S_WrongDate")), messaggi)
+        Assert.Equal(prima, Azienda.Sql(Ditta.Db, "select count(*) from partitadoppia").Rows(0)(0))
+    End Sub
+
+    <Fact>
+    Public Sub SenzaIlDirittoDiInserireIlGirocontoNonSiCorregge()
+        Giroconto()
+        Dim debito = CInt(Azienda.Sql(Ditta.Db, "select max(numerotransazione) from partitadoppiaCollegate").Rows(0)(0))
+        Azienda.ChiudiForm()
+        Azienda.Campo("VariabiliComuni", "N_transizione") = debito
+        Azienda.Campo("VariabiliComuni", "Sede_Passaggio") = 1
+        Azienda.Campo("AbilitazioneUtente", "AB_Inserisci") = False
+        Dim messaggi = Azienda.ModaliChiuse(Sub() Azienda.Chiama("ChiamaCorrezioneContabilità", "Correggi_Contabilità"))
+        Assert.Contains(CStr(Azienda.Chiama("ModuleTraduzioni", "S_NonAutorizzato")), messaggi)
+        Assert.False(Azienda.Visibile("I_GiroContoCorr"))
+        Assert.True(CBool(Azienda.Campo("ApriDbSede", "Errore")))
+    End Sub
+End Class
