@@ -19,6 +19,7 @@ Partial Friend Class S_Partita_doppia_dd
         CaricaCB(ComboSede, "Select * from elencosedi order by città", "Città", "idsede")
         CaricaCB(DataCombo4, StringaCaricaValute(1), "descrizione", "id")
         Prepara_inserimento()
+        CaricaDcBitem()
         DataCombo4.Text = CaricaValore("valute", "descrizione", "id", C_Valuta)
         If Not IsNt(P_Badge) Then N_Badge = P_Badge
         If Not IsNt(P_BadgeOri) Then N_Badge = P_BadgeOri

@@ -121,4 +121,30 @@ Public Class IpdTests
         Assert.False(Azienda.Visibile("I_GiroContoCorr"))
         Assert.True(CBool(Azienda.Campo("ApriDbSede", "Errore")))
     End Sub
+
+    <Fact>
+    Public Sub DaUnaRigaDelMastroLaContropartitaInDareSiRegistra()
+        ' A bank deposit on the ledger, the row that the ledger view hands on.
+        Azienda.Sql(Ditta.Db, "insert into partitadoppia (NumeroTransazione, IdSede, DataTransazione, DataReport, IdConto, IdProgetto, IdProgettoRendiconto, IdValuta, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi, Description, IdSedeCompetenza, IdSedeAmm) values (500, 1, @p0, @p0, 101, 10000001, 10000001, 1001, 100, 0, 100, 0, @p1, 1, 1)", New Date(2024, 3, 20), "Versamento")
+        Azienda.Campo("Variabili", "C_conto_2") = 101
+        Azienda.Campo("Variabili", "C_progetto_2") = 10000001
+        Azienda.Campo("VariabiliComuni", "C_fornitore_2") = 0
+        Azienda.Campo("VariabiliComuni", "C_SedeCompetenza") = 1
+        Azienda.Campo("VariabiliComuni", "Id_Valuta") = 1001
+        Azienda.Campo("VariabiliComuni", "N_transizione") = 500
+        Azienda.Campo("VariabiliComuni", "Sede_Passaggio") = 1
+        Azienda.ModaliChiuse(Sub() Azienda.Chiama("TreatForms", "LoadForm", "S_Partita_doppia_dd", True))
+        Assert.True(Azienda.Visibile("S_Partita_doppia_dd"))
+        Dim f = Azienda.Maschera("S_Partita_doppia_dd")
+        Assert.Equal("Versamento", f.Controls.Find("Description", True)(0).Text)
+        f.Controls.Find("account", True)(0).Text = "100,00"
+        f.Controls.Find("accountE", True)(0).Text = "100,00"
+        Azienda.Evento(f.Controls.Find("DCBItem", True)(0), "OnEnter", EventArgs.Empty)
+        Scegli(f, "DCBItem", 102)
+        Scegli(f, "DataCombo4", 1001)
+        Dim messaggi = Clic(f, "Command1")
+        Dim numero = CInt(Azienda.Sql(Ditta.Db, "select max(numerotransazione) from partitadoppia").Rows(0)(0))
+        Assert.True(numero <> 500, String.Join("|", messaggi))
+        Assert.Equal("101:0-100 102:100-0", Movimenti(numero))
+    End Sub
 End Class
