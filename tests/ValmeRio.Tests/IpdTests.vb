@@ -122,29 +122,39 @@ Public Class IpdTests
         Assert.True(CBool(Azienda.Campo("ApriDbSede", "Errore")))
     End Sub
 
-    <Fact>
-    Public Sub DaUnaRigaDelMastroLaContropartitaInDareSiRegistra()
-        ' A bank deposit on the ledger, the row that the ledger view hands on.
-        Azienda.Sql(Ditta.Db, "insert into partitadoppia (NumeroTransazione, IdSede, DataTransazione, DataReport, IdConto, IdProgetto, IdProgettoRendiconto, IdValuta, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi, Description, IdSedeCompetenza, IdSedeAmm) values (500, 1, @p0, @p0, 101, 10000001, 10000001, 1001, 100, 0, 100, 0, @p1, 1, 1)", New Date(2024, 3, 20), "Versamento")
-        Azienda.Campo("Variabili", "C_conto_2") = 101
+    ''' <summary>A ledger row of transaction 500 (account, debit, credit) handed on as the ledger view
+    ''' does to the counterpart form, which books it against account <paramref name="conto"/>.</summary>
+    Private Function Contropartita(maschera As String, numero As Integer, riga As Integer, dare As Integer, avere As Integer, conto As Integer) As String
+        Azienda.Sql(Ditta.Db, "insert into partitadoppia (NumeroTransazione, IdSede, DataTransazione, DataReport, IdConto, IdProgetto, IdProgettoRendiconto, IdValuta, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi, Description, IdSedeCompetenza, IdSedeAmm) values (@p0, 1, @p1, @p1, @p2, 10000001, 10000001, 1001, @p3, @p4, @p3, @p4, @p5, 1, 1)", numero, New Date(2024, 3, 20), riga, dare, avere, "Versamento")
+        Azienda.Campo("Variabili", "C_conto_2") = riga
         Azienda.Campo("Variabili", "C_progetto_2") = 10000001
         Azienda.Campo("VariabiliComuni", "C_fornitore_2") = 0
         Azienda.Campo("VariabiliComuni", "C_SedeCompetenza") = 1
         Azienda.Campo("VariabiliComuni", "Id_Valuta") = 1001
-        Azienda.Campo("VariabiliComuni", "N_transizione") = 500
+        Azienda.Campo("VariabiliComuni", "N_transizione") = numero
         Azienda.Campo("VariabiliComuni", "Sede_Passaggio") = 1
-        Azienda.ModaliChiuse(Sub() Azienda.Chiama("TreatForms", "LoadForm", "S_Partita_doppia_dd", True))
-        Assert.True(Azienda.Visibile("S_Partita_doppia_dd"))
-        Dim f = Azienda.Maschera("S_Partita_doppia_dd")
+        Azienda.ModaliChiuse(Sub() Azienda.Chiama("TreatForms", "LoadForm", maschera, True))
+        Assert.True(Azienda.Visibile(maschera))
+        Dim f = Azienda.Maschera(maschera)
         Assert.Equal("Versamento", f.Controls.Find("Description", True)(0).Text)
-        f.Controls.Find("account", True)(0).Text = "100,00"
-        f.Controls.Find("accountE", True)(0).Text = "100,00"
+        f.Controls.Find("account", True)(0).Text = FormatNumber(dare + avere, 2)
+        f.Controls.Find("accountE", True)(0).Text = FormatNumber(dare + avere, 2)
         Azienda.Evento(f.Controls.Find("DCBItem", True)(0), "OnEnter", EventArgs.Empty)
-        Scegli(f, "DCBItem", 102)
+        Scegli(f, "DCBItem", conto)
         Scegli(f, "DataCombo4", 1001)
         Dim messaggi = Clic(f, "Command1")
-        Dim numero = CInt(Azienda.Sql(Ditta.Db, "select max(numerotransazione) from partitadoppia").Rows(0)(0))
-        Assert.True(numero <> 500, String.Join("|", messaggi))
-        Assert.Equal("101:0-100 102:100-0", Movimenti(numero))
+        Dim nuova = CInt(Azienda.Sql(Ditta.Db, "select max(numerotransazione) from partitadoppia").Rows(0)(0))
+        Assert.True(nuova > numero, String.Join("|", messaggi))
+        Return Movimenti(nuova)
+    End Function
+
+    <Fact>
+    Public Sub DaUnaRigaDelMastroLaContropartitaInDareSiRegistra()
+        Assert.Equal("101:0-100 102:100-0", Contropartita("S_Partita_doppia_dd", 500, 101, 100, 0, 102))
+    End Sub
+
+    <Fact>
+    Public Sub DaUnaRigaDelMastroLaContropartitaInAvereSiRegistra()
+        Assert.Equal("101:100-0 102:0-100", Contropartita("S_Partita_doppia_aa", 600, 101, 0, 100, 102))
     End Sub
 End Class
