@@ -310,6 +310,16 @@ Partial Friend Class ChiusuraProgettiUltima
 		DCProgettoL.Text = CaricaValore("progetti", "titolobreve", "id", C_Progetto)
 	End Sub
 	
+	''' <summary>
+	''' Lists the project's report dates in DCInterim (text IdData), as the other project closings do.
+	''' </summary>
+	Private Sub CaricaDate()
+		sql = "SELECT Periodo, IdData FROM DateReport WHERE ID = " & C_Progetto & " AND KindOfReport = 'Report' ORDER BY IdData"
+		CaricaCB(DCInterim, sql, "IdData", "Periodo")
+		On Error Resume Next
+		DCInterim.Text = ""
+	End Sub
+	
 	Private Sub DcProgettoL_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DCProgettoL.Enter
 		If IsNt(C_Progetto) Then
 			C_Progetto = 0

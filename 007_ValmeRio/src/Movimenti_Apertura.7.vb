@@ -11,6 +11,7 @@ Partial Friend Class Movimenti_Apertura
         On Error GoTo errore
 
         Dim Vt As Integer
+        Dim rs As ADODB.Recordset
 
         Vt = 0
         sql = "Select Count(numeroTransazione) AS C  "
@@ -203,6 +204,7 @@ errore:
         On Error GoTo errore
 
         Dim Vt As Integer
+        Dim rs As ADODB.Recordset
         '--------------------------------
         Vt = 0
         sql = "Select Count(numeroTransazione) AS C  "
