@@ -169,6 +169,171 @@ Errore:
 		eventArgs.KeyChar = Microsoft.VisualBasic.Chr(KeyAscii)
 		If KeyAscii = 0 Then eventArgs.Handled = True
 	End Sub
+	''' <summary>Posts the closing (AggLgg_ChiudiCrediti) once project, dates and shares are set; the
+	''' registration date must pass ControllaDate for the project.</summary>
+	Private Sub Command1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command1.Click
+		If IsNt(C_Progetto) Or IsDate(DataChiusura.Text) = False Or IsDate(DataRegistrazione.Text) = False Then
+			MsgBox(S_NonCompleto)
+			Exit Sub
+		End If
+		If ControllaDate(CDate(DataRegistrazione.Text), CDate(DataRegistrazione.Text), C_Progetto, Id_SedeGlobale) = False Then
+			MsgBox(S_WrongDate(), MsgBoxStyle.Critical)
+			DataRegistrazione.Focus()
+			Exit Sub
+		End If
+		If MsgBox(S_SalvoPn, MsgBoxStyle.Question + MsgBoxStyle.YesNo) = MsgBoxResult.No Then Exit Sub
+		Me.Cursor = System.Windows.Forms.Cursors.AppStarting
+		AggLgg_ChiudiCrediti()
+		Me.Cursor = System.Windows.Forms.Cursors.Default
+	End Sub
+	Private Sub Command1_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command1.Enter
+		If IsNt(DataChiusura.Text) Then DataChiusura.Focus()
+	End Sub
+	Private Sub Command2_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command2.Click
+		Me.Close()
+	End Sub
+	Private Sub ChiusuraProgettiUltima_FormClosed(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+		Call Back_Form()
+	End Sub
+	Private Sub DataChiusura_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DataChiusura.Enter
+		If IsNt(C_Progetto) Then
+			DCProgettoL.Focus()
+			Exit Sub
+		End If
+		With DataChiusura : .Select(0, Len(.Text)) : End With
+	End Sub
+	Private Sub DataChiusura_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles DataChiusura.KeyPress
+		Dim KeyAscii As Short = Microsoft.VisualBasic.Asc(eventArgs.KeyChar)
+		If KeyAscii = 13 Or KeyAscii = 9 Then
+			If IsDate(DataChiusura.Text) Then
+				Me.Cursor = System.Windows.Forms.Cursors.AppStarting
+				Carica_Dati()
+				CaricaCredito()
+				Me.Cursor = System.Windows.Forms.Cursors.Default
+				DataRegistrazione.Focus()
+			End If
+		End If
+	End Sub
+	Private Sub DataRegistrazione_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DataRegistrazione.Enter
+		If IsNt(DataRegistrazione.Text) And IsDate(DataChiusura.Text) Then DataRegistrazione.Text = DataComodo
+		With DataRegistrazione : .Select(0, Len(.Text)) : End With
+	End Sub
+	Private Sub DataRegistrazione_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles DataRegistrazione.KeyPress
+		Dim KeyAscii As Short = Microsoft.VisualBasic.Asc(eventArgs.KeyChar)
+		If KeyAscii = 13 Or KeyAscii = 9 Then
+			If IsDate(DataRegistrazione.Text) Then
+				If Not ControllaDate(CDate(DataRegistrazione.Text), CDate(DataRegistrazione.Text), C_Progetto, Id_SedeGlobale) Then
+					MsgBox(S_WrongDate, MsgBoxStyle.Critical)
+					Exit Sub
+				End If
+				CreditoTotale.Focus()
+			End If
+		End If
+	End Sub
+	Private Sub DataComboD_SelectionChangeCommitted(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DataComboD.SelectionChangeCommitted
+		If DataComboD.SelectedValue Is Nothing Then Exit Sub
+		On Error Resume Next
+		C_ContattoDonor = DataComboD.SelectedValue
+		DataComboD.Text = DataComboD.GetItemText(DataComboD.SelectedItem)
+		If Not IsNt(C_ContattoDonor) Then
+			TblInput = "SELECT tipoanagrafica.IdTipoAnagrafica, tipoanagrafica.TipoAnagrafe,  tipoanagrafica.IDConto,  tipoanagrafica.idconto1,  contatti.IdContatto " & " FROM contatti INNER JOIN tipoanagrafica ON contatti.IdTipoAnagrafica = tipoanagrafica.IdTipoAnagrafica " & " where idcontatto = " & C_ContattoDonor
+			rrcd21.Open(TblInput, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+			If rrcd21.EOF = False Then
+				C_ContoDonor = rrcd21.Fields("idconto").Value
+			End If
+		Else
+			C_ContattoDonor = 0
+		End If
+		rrcd21.Close()
+		DCBItemD.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_ContoDonor)
+		DataComboD.Text = CaricaValore("contatt1", "nomeesocietà", "idcontatto", C_ContattoDonor)
+		QuotaDonor.Focus()
+	End Sub
+	Private Sub DataComboD_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DataComboD.Enter
+		If IsNt(C_Progetto) Then
+			DCProgettoL.Focus()
+			Exit Sub
+		End If
+		DataComboD.Select(0, Len(DataComboD.Text))
+	End Sub
+	Private Sub DataComboD_KeyPress(ByVal eventSender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DataComboD.KeyPress
+		If Microsoft.VisualBasic.Asc(e.KeyChar) = System.Windows.Forms.Keys.Return Or Asc(e.KeyChar) = System.Windows.Forms.Keys.Tab Then
+			On Error Resume Next
+			If Not IsNt(C_ContattoDonor) Then
+				TblInput = "SELECT tipoanagrafica.IdTipoAnagrafica, tipoanagrafica.TipoAnagrafe,  tipoanagrafica.IDConto,  tipoanagrafica.idconto1,  contatti.IdContatto " & " FROM contatti INNER JOIN tipoanagrafica ON contatti.IdTipoAnagrafica = tipoanagrafica.IdTipoAnagrafica " & " where idcontatto = " & C_ContattoDonor
+				rrcd21.Open(TblInput, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+				If rrcd21.EOF = False Then
+					C_ContoDonor = rrcd21.Fields("idconto").Value
+				End If
+			Else
+				C_ContattoDonor = 0
+			End If
+			rrcd21.Close()
+			QuotaDonor.Focus()
+			DCBItemD.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_ContoDonor)
+			DataComboD.Text = CaricaValore("contatt1", "nomeesocietà", "idcontatto", C_ContattoDonor)
+		End If
+	End Sub
+	Private Sub Option10_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Option10.CheckedChanged
+		If eventSender.Checked Then
+			Option11.Checked = False
+			CaricaDcBitem()
+		End If
+	End Sub
+	Private Sub Option11_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Option11.CheckedChanged
+		If eventSender.Checked Then
+			Option10.Checked = False
+			CaricaDcBitem()
+		End If
+	End Sub
+	Private Sub QuotaDonor_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles QuotaDonor.Enter
+		If IsNt(QuotaDonor.Text) Then
+			QuotaDonor.Text = F_IntroitiData(0, C_Progetto, CDate(DataChiusura.Text), C_ContoDonor)
+		End If
+		With QuotaDonor : .Select(0, Len(.Text)) : End With
+	End Sub
+	Private Sub QuotaDonor_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles QuotaDonor.KeyPress
+		Dim KeyAscii As Short = Microsoft.VisualBasic.Asc(eventArgs.KeyChar)
+		If KeyAscii = 13 Or KeyAscii = 9 Then
+			If IsNumeric(QuotaDonor.Text) Then
+				QuotaDonor.Text = FormatNumber(QuotaDonor.Text, 2, TriState.False)
+				Totali()
+				DCBItemPL.Focus()
+			End If
+		End If
+	End Sub
+	Private Sub QuotaTerzi_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles QuotaTerzi.Enter
+		If IsNt(QuotaTerzi.Text) Then
+			QuotaTerzi.Text = F_FondoData(0, C_Progetto, CDate(DataChiusura.Text), C_ContoTerzi)
+		End If
+		With QuotaTerzi : .Select(0, Len(.Text)) : End With
+	End Sub
+	Private Sub QuotaTerzi_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles QuotaTerzi.KeyPress
+		Dim KeyAscii As Short = Microsoft.VisualBasic.Asc(eventArgs.KeyChar)
+		If KeyAscii = 13 Or KeyAscii = 9 Then
+			If IsNumeric(QuotaTerzi.Text) Then
+				QuotaTerzi.Text = FormatNumber(QuotaTerzi.Text, 2, TriState.False)
+				Totali()
+				DCBitemOng.Focus()
+			End If
+		End If
+	End Sub
+	Private Sub QuotaOng_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles QuotaOng.Enter
+		If IsNt(QuotaOng.Text) Then
+			QuotaOng.Text = F_FondoData(0, C_Progetto, CDate(DataChiusura.Text), C_ContoOng)
+		End If
+		With QuotaOng : .Select(0, Len(.Text)) : End With
+	End Sub
+	Private Sub QuotaOng_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles QuotaOng.KeyPress
+		Dim KeyAscii As Short = Microsoft.VisualBasic.Asc(eventArgs.KeyChar)
+		If KeyAscii = 13 Or KeyAscii = 9 Then
+			If IsNumeric(QuotaOng.Text) Then
+				QuotaOng.Text = FormatNumber(QuotaOng.Text, 2, TriState.False)
+				Totali()
+				DcBitemAF.Focus()
+			End If
+		End If
+	End Sub
 	Private Sub TraduciFormChiusuraProgettiUltima()
 		On Error Resume Next
 		' Any code other than EN, ES, PO or FR falls back to the Italian labels.

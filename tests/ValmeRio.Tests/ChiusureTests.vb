@@ -1,0 +1,70 @@
+Imports System.Windows.Forms
+Imports Xunit
+
+''' <summary>The closing forms of the area "chiusure": the interim closing of a project's
+''' receivable (ChiusuraProgettiUltima, opened from Avvio_contabilita).</summary>
+Public Class ChiusuraProgettiTests
+    Inherits Contabilita
+    Implements IClassFixture(Of Azienda)
+
+    Private Shared ReadOnly Fatte As New HashSet(Of String)
+
+    Public Sub New(ditta As Azienda)
+        MyBase.New(ditta)
+        If Fatte.Add(ditta.Db) Then
+            Dim db = ditta.Db
+            ' The co-financed project of Nairobi, its report dates, the receivable account (row 7 of
+            ' TabellaContiUtili) and the donor's and other funds' accounts.
+            Azienda.Sql(db, "update progetti set IdDateStart = @p0, IdDateEnd = @p1, IdDateProroga = @p1 where ID = 10000002", New Date(2024, 1, 1), New Date(2024, 12, 31))
+            Azienda.Sql(db, "insert into AreaBilProgetti (Idprogetto, CoFin) values (10000002, 1)")
+            Azienda.Sql(db, "insert into DateReport (ID, IdData, Periodo, KindOfReport) values (10000002, @p0, 1, 'Report')", New Date(2024, 6, 30))
+            For Each conto In {New Object() {300, "Crediti progetti realizzati", "B.III.1"}, New Object() {320, "Apporto donor", "P.1"}, New Object() {330, "Altri fondi", "P.2"}}
+                Azienda.Sql(db, "insert into conti (IdConto, NomeConto, ContoReport, IdChiave, IdProgetto, IdGruppoCoge, idgruppi, IdMastro, IDTipoConto) values (@p0, @p1, @p2, @p2, 10000001, 52, 'D.07', 2, 1)", conto(0), conto(1), conto(2))
+            Next
+            Azienda.Sql(db, "delete from TabellaContiUtili where id = 7")
+            Azienda.Sql(db, "insert into TabellaContiUtili (id, IDConto, Description) values (7, 300, @p0)", "Crediti progetti realizzati")
+        End If
+    End Sub
+
+    ''' <summary>Fills the form as a user closing the project's first half does: project, closing date
+    ''' (Enter loads the grid and the receivable), registration date, receivable split between the
+    ''' donor and the other funds.</summary>
+    Private Function Chiusura(registrazione As String) As Form
+        Dim f = Apri("ChiusuraProgettiUltima")
+        Scegli(f, "DCProgettoL", 10000002)
+        Assert.Equal("Pozzi Kenya", Controllo(f, "DCProgettoL").Text)
+        Dim interim = CType(Controllo(f, "DCInterim"), ComboBox)
+        Assert.Contains(interim.Items.Cast(Of Object), Function(i) interim.GetItemText(i).StartsWith("30/06/2024"))
+        Controllo(f, "DataChiusura").Text = "30/06/2024"
+        Azienda.ModaliChiuse(Sub() Azienda.Evento(Controllo(f, "DataChiusura"), "OnKeyPress", New KeyPressEventArgs(ChrW(13))))
+        Controllo(f, "DataRegistrazione").Text = registrazione
+        Controllo(f, "CreditoTotale").Text = "1000"
+        Scegli(f, "DCBItemD", 320)
+        Controllo(f, "QuotaDonor").Text = "600"
+        Scegli(f, "DcBitemAF", 330)
+        Controllo(f, "QuotaAltriF").Text = "400"
+        ' Enter on the last share totals them and enables the registration.
+        Azienda.Evento(Controllo(f, "QuotaAltriF"), "OnKeyPress", New KeyPressEventArgs(ChrW(13)))
+        Assert.Equal("1.000,00", Controllo(f, "TotaledaReg").Text)
+        Return f
+    End Function
+
+    <Fact>
+    Public Sub LaChiusuraInterimRegistraCreditoEQuote()
+        Dim f = Chiusura("30/06/2024")
+        Clic(f, "Command1")
+        Dim numero = Ultima()
+        ' The receivable leaves on credit; the donor's and the other funds' shares enter on debit.
+        Assert.Equal("300:0-1000 320:600-0 330:400-0", Movimenti(numero))
+        Assert.Equal(10000002, CInt(Azienda.Sql(Ditta.Db, "select max(idprogettorendiconto) from partitadoppia where numerotransazione = @p0", numero).Rows(0)(0)))
+    End Sub
+
+    <Fact>
+    Public Sub UnaRegistrazioneNelPeriodoChiusoNonRegistraLaChiusura()
+        Dim righe = Azienda.Sql(Ditta.Db, "select count(*) from partitadoppia").Rows(0)(0)
+        Dim f = Chiusura("15/06/2023")
+        Dim messaggi = Clic(f, "Command1")
+        Assert.Contains(CStr(Azienda.Chiama("ModuleTraduzioni", "S_WrongDate")), messaggi)
+        Assert.Equal(righe, Azienda.Sql(Ditta.Db, "select count(*) from partitadoppia").Rows(0)(0))
+    End Sub
+End Class
