@@ -2,7 +2,8 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>The closing forms of the area "chiusure": the interim closing of a project's
-''' receivable (ChiusuraProgettiUltima, opened from Avvio_contabilita).</summary>
+''' receivable (ChiusuraProgettiUltima) and the opening entries' review (Movimenti_Apertura), both
+''' opened from Avvio_contabilita.</summary>
 Public Class ChiusuraProgettiTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
@@ -21,7 +22,9 @@ Public Class ChiusuraProgettiTests
             For Each conto In {New Object() {300, "Crediti progetti realizzati", "B.III.1"}, New Object() {320, "Apporto donor", "P.1"}, New Object() {330, "Altri fondi", "P.2"}}
                 Azienda.Sql(db, "insert into conti (IdConto, NomeConto, ContoReport, IdChiave, IdProgetto, IdGruppoCoge, idgruppi, IdMastro, IDTipoConto) values (@p0, @p1, @p2, @p2, 10000001, 52, 'D.07', 2, 1)", conto(0), conto(1), conto(2))
             Next
-            Azienda.Sql(db, "delete from TabellaContiUtili where id = 7")
+            Azienda.Sql(db, "insert into conti (IdConto, NomeConto, ContoReport, IdChiave, IdProgetto, IdGruppoCoge, idgruppi, IdMastro, IDTipoConto) values (340, @p0, 'Z.340', 'Z.340', 10000001, 52, 'D.07', 5, 1)", "Apertura")
+            Azienda.Sql(db, "delete from TabellaContiUtili where id in (1, 7)")
+            Azienda.Sql(db, "insert into TabellaContiUtili (id, IDConto, Description) values (1, 340, @p0)", "Apertura")
             Azienda.Sql(db, "insert into TabellaContiUtili (id, IDConto, Description) values (7, 300, @p0)", "Crediti progetti realizzati")
         End If
     End Sub
@@ -66,5 +69,19 @@ Public Class ChiusuraProgettiTests
         Dim messaggi = Clic(f, "Command1")
         Assert.Contains(CStr(Azienda.Chiama("ModuleTraduzioni", "S_WrongDate")), messaggi)
         Assert.Equal(righe, Azienda.Sql(Ditta.Db, "select count(*) from partitadoppia").Rows(0)(0))
+    End Sub
+    <Fact>
+    Public Sub IlMenuMostraLeAperturedellEsercizio()
+        ' The opening of the year 2024 (the books are closed on 31/12/2023): the bank against the
+        ' opening account.
+        For Each riga In {New Object() {100, 500, 0}, New Object() {340, 0, 500}}
+            Azienda.Sql(Ditta.Db, "insert into partitadoppia (NumeroTransazione, IdSede, DataTransazione, DataReport, IDConto, IdProgetto, idprogettorendiconto, IdSedeCompetenza, IdSedeAmm, IDContatto, IdValuta, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi, Description) values (900, 1, @p0, @p0, @p1, 10000001, 10000001, 1, 1, 0, 1001, @p2, @p3, @p2, @p3, @p4)", New Date(2024, 1, 1), riga(0), riga(1), riga(2), "Apertura")
+        Next
+        Clic(Apri("Avvio_contabilita"), "Button19")
+        Assert.True(Azienda.Visibile("Movimenti_Apertura"))
+        ' The balances to carry over, the opening account itself left out.
+        Dim griglia = CType(Controllo(Azienda.Maschera("Movimenti_Apertura"), "DataGridSaldi"), DataGridView)
+        Dim saldi = griglia.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) r.Cells("ContoReport").Value & ":" & CDec(r.Cells("SaldoTot").Value).ToString("0"))
+        Assert.Equal({"C.IV.1.1:500"}, saldi.ToArray())
     End Sub
 End Class
