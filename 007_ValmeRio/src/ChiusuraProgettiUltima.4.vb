@@ -8,7 +8,7 @@ Partial Friend Class ChiusuraProgettiUltima
 	Private Sub DCBitemOng_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DCBitemOng.SelectionChangeCommitted
 		If DCBitemOng.SelectedValue Is Nothing Then Exit Sub
 		C_ContoOng = DCBitemOng.SelectedValue
-		DCBitemOng.Text = DCBitemOng.SelectedItem.ToString
+		DCBitemOng.Text = DCBitemOng.GetItemText(DCBitemOng.SelectedItem)
 		' A fund amount at the closing date is proposed only when the quota box passes IsNt, so an
 		' amount the user typed is kept. CDate needs a valid date in DataChiusura, so the closing
 		' date must come before the account.
@@ -118,7 +118,7 @@ Partial Friend Class ChiusuraProgettiUltima
 	Private Sub DCBItemPl_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DCBItemPL.SelectionChangeCommitted
 		If DCBItemPL.SelectedValue Is Nothing Then Exit Sub
 		C_ContoTerzi = DCBItemPL.SelectedValue
-		DCBItemPL.Text = DCBItemPL.SelectedItem.ToString
+		DCBItemPL.Text = DCBItemPL.GetItemText(DCBItemPL.SelectedItem)
 		If IsNt(QuotaTerzi.Text) Then
 			QuotaTerzi.Text = F_FondoData(0, C_Progetto, CDate(DataChiusura.Text), C_ContoTerzi)
 		End If
@@ -176,7 +176,7 @@ Partial Friend Class ChiusuraProgettiUltima
 	Private Sub DCBItemD_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DCBItemD.SelectionChangeCommitted
 		If DCBItemD.SelectedValue Is Nothing Then Exit Sub
 		C_ContoDonor = DCBItemD.SelectedValue
-		DCBItemD.Text = DCBItemD.SelectedItem.ToString
+		DCBItemD.Text = DCBItemD.GetItemText(DCBItemD.SelectedItem)
 		If IsNt(QuotaDonor.Text) Then
 			' The donor share is proposed from income at the closing date (F_IntroitiData), while
 			' the other shares use F_FondoData.
@@ -275,7 +275,7 @@ Partial Friend Class ChiusuraProgettiUltima
 		' project id.
 		If DCProgettoL.SelectedValue Is Nothing Then Exit Sub
 		C_Progetto = DCProgettoL.SelectedValue
-		DCProgettoL.Text = DCProgettoL.SelectedItem.ToString
+		DCProgettoL.Text = DCProgettoL.GetItemText(DCProgettoL.SelectedItem)
 		If Not IsNt(C_Progetto) Then
 			DCProgettoL.Text = CaricaValore("progetti", "titolobreve", "id", C_Progetto)
 			If Not IsNt(C_Progetto) Then

@@ -184,7 +184,7 @@ errore:
         sql &= vbCrLf & " FROM  tabellacontiutili AS T "
         sql &= vbCrLf & " INNER Join  conti ON T.IDConto = conti.IdConto"
         sql &= vbCrLf & " WHERE(T.ID = 7)"
-        sql &= vbCrLf & " UNION"
+        sql &= vbCrLf & " UNION SELECT"
         sql &= vbCrLf & " TOP (100) PERCENT "
         sql &= vbCrLf & " T1.ID"
         sql &= vbCrLf & " , T1.Description"
@@ -198,7 +198,7 @@ errore:
         '=========================================================================================================================================
         sql &= vbCrLf & " FROM  TabellaContiUtiliTransfersHq AS T1 "
         sql &= vbCrLf & " INNER JOIN conti ON T1.IDConto = conti.IdConto"
-        sql &= vbCrLf & " 'WHERE (T1.Id = 25"
+        sql &= vbCrLf & " WHERE (T1.Id = 25"
         sql &= vbCrLf & " Or T1.Id = 26"
         sql &= vbCrLf & " Or T1.Id = 23"
         sql &= vbCrLf & " Or T1.Id = 21"
@@ -281,7 +281,7 @@ errore:
         If DCBItemT.SelectedValue Is Nothing Then Exit Sub
         '==========================================================================================================================================================
         C_ContoTerzi = CDbl(DCBItemT.SelectedValue)
-        DCBItemT.Text = DCBItemT.SelectedItem.ToString
+        DCBItemT.Text = DCBItemT.GetItemText(DCBItemT.SelectedItem)
         '=========================================================================================================================================================
         If IsNothing.IsNt(QuotaTerzi.Text) = True Then
             QuotaTerzi.Text = StampaRicevuta.F_FondoData(0, C_Progetto, DataChiusura.Text, C_ContoTerzi)
@@ -360,7 +360,7 @@ errore:
         If DCBItemAF.SelectedValue Is Nothing Then Exit Sub
         ' Choosing an other-funds account sets only the account; no contact is asked for.
         C_ContoAltriF = CDbl(DCBItemAF.SelectedValue)
-        DCBItemAF.Text = DCBItemAF.SelectedItem.ToString
+        DCBItemAF.Text = DCBItemAF.GetItemText(DCBItemAF.SelectedItem)
         '=========================================================================================================================================================
         If IsNothing.IsNt(QuotaAltriF.Text) = True Then
             QuotaAltriF.Text = StampaRicevuta.F_FondoData(0, C_Progetto, DataChiusura.Text, C_ContoAltriF)
@@ -433,7 +433,7 @@ errore:
         End If
         On Error Resume Next
         C_ContattoPl = CDbl(DataComboPl.SelectedValue)
-        DataComboPl.Text = DataComboPl.SelectedItem.ToString
+        DataComboPl.Text = DataComboPl.GetItemText(DataComboPl.SelectedItem)
         '======================================================================================================================
         If Not IsNothing.IsNt(C_ContattoPl) Then
             ' Same lookup as on Enter or Tab, so choosing from the list and confirming by key

@@ -13,7 +13,7 @@ Partial Friend Class ChiusuraProgettiUltima
 		' swallowed too.
 		On Error Resume Next
 		C_ContattoTerzi = DataComboT.SelectedValue
-		DataComboT.Text = DataComboT.SelectedItem.ToString
+		DataComboT.Text = DataComboT.GetItemText(DataComboT.SelectedItem)
 		If Not IsNt(C_ContattoTerzi) Then
 			TblInput = "SELECT tipoanagrafica.IdTipoAnagrafica, tipoanagrafica.TipoAnagrafe,  tipoanagrafica.IDConto,  tipoanagrafica.idconto1,  contatti.IdContatto " & " FROM contatti INNER JOIN tipoanagrafica ON contatti.IdTipoAnagrafica = tipoanagrafica.IdTipoAnagrafica " & " where idcontatto = " & C_ContattoTerzi
 			rrcd21.Open(TblInput, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)

@@ -24,13 +24,15 @@ Public Class ChiusuraProgettiTests
             Next
             Azienda.Sql(db, "insert into conti (IdConto, NomeConto, ContoReport, IdChiave, IdProgetto, IdGruppoCoge, idgruppi, IdMastro, IDTipoConto) values (340, @p0, 'Z.340', 'Z.340', 10000001, 52, 'D.07', 5, 1)", "Apertura")
             Azienda.Sql(db, "delete from TabellaContiUtili where id in (1, 7)")
+            ' The project's receivable of the first half of 2024.
+            Azienda.Sql(db, "insert into partitadoppia (NumeroTransazione, IdSede, DataTransazione, DataReport, IDConto, IdProgetto, idprogettorendiconto, IdValuta, EuroDepositi, EuroPrelievi) values (800, 1, @p0, @p0, 300, 10000001, 10000002, 1001, 1000, 0)", New Date(2024, 3, 15))
             Azienda.Sql(db, "insert into TabellaContiUtili (id, IDConto, Description) values (1, 340, @p0)", "Apertura")
             Azienda.Sql(db, "insert into TabellaContiUtili (id, IDConto, Description) values (7, 300, @p0)", "Crediti progetti realizzati")
         End If
     End Sub
 
     ''' <summary>Fills the form as a user closing the project's first half does: project, closing date
-    ''' (Enter loads the grid and the receivable), registration date, receivable split between the
+    ''' (Enter loads the grid and the receivable from the books), registration date, receivable split between the
     ''' donor and the other funds.</summary>
     Private Function Chiusura(registrazione As String) As Form
         Dim f = Apri("ChiusuraProgettiUltima")
@@ -41,7 +43,6 @@ Public Class ChiusuraProgettiTests
         Controllo(f, "DataChiusura").Text = "30/06/2024"
         Azienda.ModaliChiuse(Sub() Azienda.Evento(Controllo(f, "DataChiusura"), "OnKeyPress", New KeyPressEventArgs(ChrW(13))))
         Controllo(f, "DataRegistrazione").Text = registrazione
-        Controllo(f, "CreditoTotale").Text = "1000"
         Scegli(f, "DCBItemD", 320)
         Controllo(f, "QuotaDonor").Text = "600"
         Scegli(f, "DcBitemAF", 330)
@@ -55,11 +56,12 @@ Public Class ChiusuraProgettiTests
     <Fact>
     Public Sub LaChiusuraInterimRegistraCreditoEQuote()
         Dim f = Chiusura("30/06/2024")
+        Assert.Equal("1.000,00", Controllo(f, "CreditoTotale").Text)
+        Assert.Equal(1, CType(Controllo(f, "DataGrid5"), DataGridView).Rows.Cast(Of DataGridViewRow).Count(Function(r) Not r.IsNewRow))
         Clic(f, "Command1")
-        Dim numero = Ultima()
+        Dim numero = Azienda.Sql(Ditta.Db, "select max(numerotransazione) from partitadoppia where idprogettorendiconto = 10000002 and DataTransazione = @p0", New Date(2024, 6, 30)).Rows(0)(0)
         ' The receivable leaves on credit; the donor's and the other funds' shares enter on debit.
         Assert.Equal("300:0-1000 320:600-0 330:400-0", Movimenti(numero))
-        Assert.Equal(10000002, CInt(Azienda.Sql(Ditta.Db, "select max(idprogettorendiconto) from partitadoppia where numerotransazione = @p0", numero).Rows(0)(0)))
     End Sub
 
     <Fact>
