@@ -2,9 +2,9 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>The closing forms of the area "chiusure": the interim closing of a project's
-''' receivable (ChiusuraProgettiUltima) and the opening entries' review (Movimenti_Apertura), both
-''' opened from Avvio_contabilita.</summary>
-Public Class ChiusuraProgettiTests
+''' receivable (ChiusuraProgettiUltima), the opening entries' review (Movimenti_Apertura) and the
+''' closing of a contact's balances between projects (ChiusuraPatrimonialiC), opened from Avvio_contabilita.</summary>
+Public Class ChiusureMaschereTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
@@ -24,6 +24,19 @@ Public Class ChiusuraProgettiTests
             Next
             Azienda.Sql(db, "insert into conti (IdConto, NomeConto, ContoReport, IdChiave, IdProgetto, IdGruppoCoge, idgruppi, IdMastro, IDTipoConto) values (340, @p0, 'Z.340', 'Z.340', 10000001, 52, 'D.07', 5, 1)", "Apertura")
             Azienda.Sql(db, "delete from TabellaContiUtili where id in (1, 7)")
+            ' A supplier owed 300 on the NGO project and owing 300 on Nairobi's, and the transit accounts of
+            ' the closings (row 16 of TabellaContiUtili, row 10 of TabellaContiUtiliTransfersHq).
+            Azienda.Sql(db, "insert into contatti (IdContatto, NomeSocietà) values (5000, @p0)", "Fornitore Uno")
+            For Each conto In {New Object() {350, "Transitorio patrimoniale", "Z.350", 2}, New Object() {360, "Transitorio economico", "Z.360", 1}, New Object() {370, "Fornitori", "D.7.1", 2}}
+                Azienda.Sql(db, "insert into conti (IdConto, NomeConto, ContoReport, IdChiave, IdProgetto, IdGruppoCoge, idgruppi, IdMastro, IDTipoConto) values (@p0, @p1, @p2, @p2, 10000001, 52, 'D.07', @p3, 1)", conto(0), conto(1), conto(2), conto(3))
+            Next
+            Azienda.Sql(db, "delete from TabellaContiUtili where id = 16")
+            Azienda.Sql(db, "insert into TabellaContiUtili (id, IDConto, Description) values (16, 350, @p0)", "Transitorio")
+            Azienda.Sql(db, "delete from TabellaContiUtiliTransfersHq where id = 10")
+            Azienda.Sql(db, "insert into TabellaContiUtiliTransfersHq (id, IDConto, Description) values (10, 360, @p0)", "Transitorio")
+            For Each riga In {New Object() {10000001, 1, 0, 300}, New Object() {10000002, 2, 300, 0}}
+                Azienda.Sql(db, "insert into partitadoppia (NumeroTransazione, IdSede, DataTransazione, DataReport, IDConto, IdGruppo, IDContatto, IdProgetto, idprogettorendiconto, IdSedeCompetenza, IdSedeAmm, IdValuta, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi) values (700, 1, @p0, @p0, 370, 52, 5000, 10000001, @p1, @p2, @p2, 1001, @p3, @p4, @p3, @p4)", New Date(2024, 2, 10), riga(0), riga(1), riga(2), riga(3))
+            Next
             ' The project's receivable of the first half of 2024.
             Azienda.Sql(db, "insert into partitadoppia (NumeroTransazione, IdSede, DataTransazione, DataReport, IDConto, IdProgetto, idprogettorendiconto, IdValuta, EuroDepositi, EuroPrelievi) values (800, 1, @p0, @p0, 300, 10000001, 10000002, 1001, 1000, 0)", New Date(2024, 3, 15))
             Azienda.Sql(db, "insert into TabellaContiUtili (id, IDConto, Description) values (1, 340, @p0)", "Apertura")
@@ -85,5 +98,38 @@ Public Class ChiusuraProgettiTests
         Dim griglia = CType(Controllo(Azienda.Maschera("Movimenti_Apertura"), "DataGridSaldi"), DataGridView)
         Dim saldi = griglia.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) r.Cells("ContoReport").Value & ":" & CDec(r.Cells("SaldoTot").Value).ToString("0"))
         Assert.Equal({"C.IV.1.1:500"}, saldi.ToArray())
+    End Sub
+
+    ''' <summary>ChiusuraPatrimonialiC as Avvio_contabilita's Command32 opens it (LoadForm; the designer
+    ''' keeps that button hidden), the supplier's balances of the year loaded.</summary>
+    Private Function Compensazione() As Form
+        Dim f = Apri("ChiusuraPatrimonialiC")
+        Scegli(f, "DCSede", 1)
+        Scegli(f, "DataCombo2", 5000)
+        Assert.Equal("Fornitore Uno", Controllo(f, "DataCombo2").Text)
+        Assert.Equal(2, CType(Controllo(f, "DataGrid1"), DataGridView).Rows.Cast(Of DataGridViewRow).Count(Function(r) Not r.IsNewRow))
+        Controllo(f, "Descrizione").Text = "Compensazione Fornitore Uno"
+        Return f
+    End Function
+
+    <Fact>
+    Public Sub LaChiusuraDiUnContattoEstingueISaldiSulTransitorio()
+        Dim f = Compensazione()
+        Controllo(f, "DataReg").Text = "31/12/2024"
+        Dim messaggi = Clic(f, "Command1")
+        Assert.Contains(messaggi, Function(m) m.StartsWith(CStr(Azienda.Chiama("ModuleTraduzioni", "S_InfoRegTra"))))
+        ' Each balance is reversed on its project against the transit account, which nets to zero.
+        Dim t = Azienda.Sql(Ditta.Db, "select idconto, idprogettorendiconto, sum(eurodepositi - europrelievi) from partitadoppia where Description = @p0 group by idconto, idprogettorendiconto order by idconto, idprogettorendiconto", "Compensazione Fornitore Uno")
+        Assert.Equal("350:10000001:-300 350:10000002:300 370:10000001:300 370:10000002:-300", String.Join(" ", t.Rows.Cast(Of DataRow).Select(Function(r) r(0) & ":" & r(1) & ":" & CDec(r(2)).ToString("0"))))
+    End Sub
+
+    <Fact>
+    Public Sub LaChiusuraDiUnContattoNelPeriodoChiusoNonRegistra()
+        Dim righe = Azienda.Sql(Ditta.Db, "select count(*) from partitadoppia").Rows(0)(0)
+        Dim f = Compensazione()
+        Controllo(f, "DataReg").Text = "15/06/2023"
+        Dim messaggi = Clic(f, "Command1")
+        Assert.Contains(messaggi, Function(m) m.StartsWith(CStr(Azienda.Chiama("ModuleTraduzioni", "S_WrongDate"))))
+        Assert.Equal(righe, Azienda.Sql(Ditta.Db, "select count(*) from partitadoppia").Rows(0)(0))
     End Sub
 End Class
