@@ -274,6 +274,13 @@ Errore:
 			DataComboD.Text = CaricaValore("contatt1", "nomeesocietà", "idcontatto", C_ContattoDonor)
 		End If
 	End Sub
+	Private Sub DataGrid5_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DataGrid5.Click
+		If IsNt(DataGrid5.Rows.Count) Then Exit Sub
+		On Error Resume Next
+		PosStart5 = DataGrid5.FirstDisplayedScrollingRowIndex
+		PosDgv5 = 0
+		PosDgv5 = DataGrid5.CurrentRow.Index
+	End Sub
 	Private Sub Option10_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Option10.CheckedChanged
 		If eventSender.Checked Then
 			Option11.Checked = False
