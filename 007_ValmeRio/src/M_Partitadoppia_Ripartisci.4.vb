@@ -64,7 +64,7 @@ Partial Class M_Partitadoppia_Ripartisci
 		TraduciFormM_partitadoppia_Ripartisci()
 		
 		' Each workstation has its own temp table, suffixed with NomePc, which must start empty.
-		EseguiSql(cn, "delete  from templgg" & NomePc)
+		EseguiSqlComm("delete  from templgg" & NomePc)
 		
 		Close_rrcd()
 		Errore = False
@@ -89,7 +89,7 @@ Partial Class M_Partitadoppia_Ripartisci
 			Label24.Visible = False
 		End If
 		
-		EseguiSql(cn, "delete from templgg" & NomePc)
+		EseguiSqlComm("delete from templgg" & NomePc)
 		Cursor = System.Windows.Forms.Cursors.Default
 		C_Donor = 0
 		tblinput1 = "SELECT * FROM PartitaDoppia WHERE  "
