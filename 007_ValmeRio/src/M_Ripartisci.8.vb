@@ -255,7 +255,7 @@ PrimaOK:
             End While
 
             rcd.Close()
-            CheckDifferenceNTransazione(iii, Id_SedeGlobale)
+            GestionecambiProgetto.CheckDifferenceNTransazione(iii, Id_SedeGlobale)
 LoopergiroTotale:
             rrcd0.[MoveNext]()
         End While

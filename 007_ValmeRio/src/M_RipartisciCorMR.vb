@@ -36,6 +36,8 @@ Partial Friend Class M_RipartisciCorMR
     Dim VerificaSeBustaBaga As Boolean
     Dim C_SedeAmm As Double
     Dim C_Sede As Double
+    Dim C_IdGruppoTransitorio As Double
+    Dim C_contoTransitorio As Double
     Dim C_SedeC As Double
     Dim C_progettorendicontoOrigine As Double, C_progettoOrigine As Double
     Dim C_sedeAmmOrigine As Double, C_SedeCompetenzaOrigine As Double

@@ -462,6 +462,11 @@ L0:
         Resume Next
 
     End Sub
+    ' Selects the current cell of the grid, so that the cell reached by the keys stands out.
+    Public Sub EvidenziaCella(ByRef Griglia As DataGridView, ByVal sender As Object, ByVal e As KeyEventArgs)
+        If Griglia Is Nothing OrElse Griglia.CurrentCell Is Nothing Then Exit Sub
+        Griglia.CurrentCell.Selected = True
+    End Sub
     Public Function LoadBakControl(ByRef CD As OpenFileDialog, ByRef Filename As String) As Boolean
         On Error Resume Next
         Dim DoNumero As Short
