@@ -14,9 +14,12 @@ Public Class RipartTests
         MyBase.New(ditta)
         Dim db = ditta.Db
         If Azienda.Sql(db, "select * from contatti where IdContatto = 700").Rows.Count = 0 Then
-            Azienda.Sql(db, "insert into gruppicoge (IDGruppo, IdGruppi, Gruppi, category) values (60, 'B.7', @p0, 'C')", "Servizi")
+            Azienda.Sql(db, "insert into gruppicoge (IDGruppo, IdGruppi, Gruppi, category, IDMacro) values (60, 'B.7', @p0, 'C', 1)", "Servizi")
             Azienda.Sql(db, "insert into conti (IdConto, NomeConto, ContoReport, IdChiave, IdProgetto, IdGruppoCoge, idgruppi, IdMastro, IDTipoConto) values (300, @p0, 'D.7.1', 'D.7.1', 10000001, 52, 'D.07', 2, 1)", "Fornitori")
             Azienda.Sql(db, "insert into conti (IdConto, NomeConto, ContoReport, IdChiave, IdProgetto, IdGruppoCoge, idgruppi, IdMastro, IDTipoConto) values (400, @p0, 'B.7.1', 'B.7.1', 10000001, 60, 'B.7', 1, 1)", "Cancelleria")
+            ' The transit account of the cost splits (TabellaContiUtili 16).
+            Azienda.Sql(db, "insert into conti (IdConto, NomeConto, ContoReport, IdChiave, IdProgetto, IdGruppoCoge, idgruppi, IdMastro, IDTipoConto) values (500, @p0, 'D.7.9', 'D.7.9', 10000001, 52, 'D.07', 2, 1)", "Transitorio")
+            Azienda.Sql(db, "insert into TabellaContiUtili (ID, IDConto, Description) values (16, 500, @p0)", "Transitorio")
             Azienda.Sql(db, "insert into tipoanagrafica (IdTipoAnagrafica, TipoAnagrafe, IDConto, idconto1) values (2, @p0, 300, 300)", "Fornitori")
             Azienda.Sql(db, "insert into contatti (IdContatto, NomeSocietà, IdTipoAnagrafica) values (700, @p0, 2)", "Cartoleria Rossi")
         End If
@@ -36,6 +39,48 @@ Public Class RipartTests
         Controllo(f, "CampoDes").Text = "Carta e penne"
         Return f
     End Function
+
+    ''' <summary>Picks a posting's cost line in RipartizioneSpese (accounting menu, Command2), as
+    ''' a user splitting it does, and opens M_Partitadoppia_Ripartisci on it.</summary>
+    Private Function Ripartizione(numero As Integer) As List(Of String)
+        Apri("Avvio_contabilita")
+        Clic(Azienda.Maschera("Avvio_contabilita"), "Command2")
+        Dim r = Azienda.Maschera("RipartizioneSpese")
+        Controllo(r, "Text1").Text = CStr(numero)
+        Scegli(r, "DataCombo1", 1)
+        Dim g = CType(Controllo(r, "DataGrid1"), DataGridView)
+        g.CurrentCell = g.Rows.Cast(Of DataGridViewRow).First(Function(x) CInt(x.Cells("numerotransazione").Value) = numero).Cells("numerotransazione")
+        Return Clic(r, "Command1")
+    End Function
+
+    ''' <summary>The Enter key in a box, as a user confirming it.</summary>
+    Private Shared Function Invio(f As Form, nome As String) As List(Of String)
+        Return Azienda.ModaliChiuse(Sub() Azienda.Evento(Controllo(f, nome), "OnKeyPress", New KeyPressEventArgs(ChrW(13))))
+    End Function
+
+    <Fact>
+    Public Sub UnaSpesaSiRipartisceSuUnAltroProgetto()
+        For Each riga In {New Object() {400, 300, 0}, New Object() {100, 0, 300}}
+            Azienda.Sql(Ditta.Db, "insert into partitadoppia (NumeroTransazione, IdSede, DataTransazione, DataReport, IdConto, IdGruppo, IdProgetto, IdProgettoRendiconto, IdValuta, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi, Description, IdSedeCompetenza, IdSedeAmm) values (900, 1, @p0, @p0, @p1, 60, 10000001, 10000001, 1001, @p2, @p3, @p2, @p3, @p4, 1, 1)", New Date(2024, 5, 10), riga(0), riga(1), riga(2), "Affitto")
+        Next
+        Dim messaggi = Ripartizione(900)
+        Assert.True(Azienda.Visibile("M_Partitadoppia_Ripartisci"), String.Join("|", messaggi))
+        Dim f = Azienda.Maschera("M_Partitadoppia_Ripartisci")
+        Assert.Equal("300,00", Controllo(f, "TotaleOriginale").Text)
+        Scegli(f, "DcProgetto", 10000002)
+        Scegli(f, "ComboSede", 2)
+        Scegli(f, "DcBItem", 400)
+        Controllo(f, "Description").Text = "Affitto Nairobi"
+        Invio(f, "Description")
+        Controllo(f, "Data").Text = "10/05/2024"
+        Controllo(f, "Data_report").Text = "10/05/2024"
+        Controllo(f, "Importo").Text = "300"
+        messaggi = Invio(f, "Importo")
+        messaggi.AddRange(Clic(f, "Command2"))
+        ' The cost leaves the NGO for the transit account, and the project takes it from there.
+        Dim righe = Azienda.Sql(Ditta.Db, "select idconto, idprogettorendiconto, eurodepositi - europrelievi from partitadoppia where description = @p0 order by numerotransazione, idconto", "Affitto Nairobi")
+        Assert.Equal("400:10000001:-300 500:10000001:300 400:10000002:300 500:10000002:-300", String.Join(" ", righe.Rows.Cast(Of DataRow).Select(Function(x) x(0) & ":" & x(1) & ":" & CDec(x(2)).ToString("0"))))
+    End Sub
 
     <Fact>
     Public Sub UnAcquistoRegistraFornitoreECosto()
