@@ -2,9 +2,10 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' The purchases form (GestioneAcquisti_14, opened as the entries hub's Purchases button opens it)
-''' on the company of the closing and transfer tests, with a supplier whose type names its account
-''' and a cost account of the NGO project.
+''' The cost split (RipartizioneSpese > M_Partitadoppia_Ripartisci, from the accounting menu) and the
+''' purchases form (GestioneAcquisti_14, opened as the entries hub's Purchases button opens it) on
+''' the company of the closing and transfer tests, with a cost account, the transit account of the
+''' splits and a supplier whose type names its account.
 ''' </summary>
 Public Class RipartTests
     Inherits Contabilita
@@ -80,6 +81,21 @@ Public Class RipartTests
         ' The cost leaves the NGO for the transit account, and the project takes it from there.
         Dim righe = Azienda.Sql(Ditta.Db, "select idconto, idprogettorendiconto, eurodepositi - europrelievi from partitadoppia where description = @p0 order by numerotransazione, idconto", "Affitto Nairobi")
         Assert.Equal("400:10000001:-300 500:10000001:300 400:10000002:300 500:10000002:-300", String.Join(" ", righe.Rows.Cast(Of DataRow).Select(Function(x) x(0) & ":" & x(1) & ":" & CDec(x(2)).ToString("0"))))
+    End Sub
+
+    <Fact>
+    Public Sub UnaSpesaDelPeriodoChiusoSiRipartisceDalPrimoGiornoAperto()
+        For Each riga In {New Object() {400, 80, 0}, New Object() {100, 0, 80}}
+            Azienda.Sql(Ditta.Db, "insert into partitadoppia (NumeroTransazione, IdSede, DataTransazione, DataReport, IdConto, IdGruppo, IdProgetto, IdProgettoRendiconto, IdValuta, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi, Description, IdSedeCompetenza, IdSedeAmm) values (910, 1, @p0, @p0, @p1, 60, 10000001, 10000001, 1001, @p2, @p3, @p2, @p3, @p4, 1, 1)", New Date(2023, 5, 12), riga(0), riga(1), riga(2), "Affitto 2023")
+        Next
+        ' The company's books are final up to 31/12/2023 (contatorepd's date).
+        If Azienda.Sql(Ditta.Db, "select * from contatorepd").Rows.Count = 0 Then Azienda.Sql(Ditta.Db, "insert into contatorepd (contatore) values (0)")
+        Azienda.Sql(Ditta.Db, "update contatorepd set iddate = @p0", New Date(2023, 12, 31))
+        Dim messaggi = Ripartizione(910)
+        Assert.Contains(CStr(Azienda.Chiama("ModuleTraduzioni", "S_WrongDate")), messaggi)
+        Dim f = Azienda.Maschera("M_Partitadoppia_Ripartisci")
+        Assert.Equal("01/01/2024", Controllo(f, "DataOrigine").Text)
+        Assert.Equal("01/01/2024", Controllo(f, "DatareportOrigine").Text)
     End Sub
 
     <Fact>
