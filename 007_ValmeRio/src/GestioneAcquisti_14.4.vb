@@ -7,7 +7,7 @@ Partial Friend Class GestioneAcquisti_14
     Private Sub DataCombo1_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataCombo1.SelectionChangeCommitted
         If DataCombo1.SelectedValue Is Nothing Then Exit Sub
         C_Contatto = DataCombo1.SelectedValue
-        DataCombo1.Text = DataCombo1.SelectedItem.ToString
+        DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem)
         If Not IsNt(C_Contatto) Then
             N_Badge = F_Badge(C_Contatto)
             Id_Badge = C_Contatto
@@ -112,7 +112,7 @@ cancel:
     Private Sub DataCombo4_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataCombo4.SelectionChangeCommitted
         If DataCombo4.SelectedValue Is Nothing Then Exit Sub
         C_Valuta = DataCombo4.SelectedValue
-        DataCombo4.Text = DataCombo4.SelectedItem.ToString
+        DataCombo4.Text = DataCombo4.GetItemText(DataCombo4.SelectedItem)
         ' Eurodepositi is enabled only once a currency is set.
         If Not IsNt(C_Valuta) Then
             Eurodepositi.Enabled = True
@@ -256,7 +256,7 @@ canc:
     Private Sub DCBItemBLine_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DCBItemBLine.SelectionChangeCommitted
         If DCBItemBLine.SelectedValue Is Nothing Then Exit Sub
         Cd_conto = DCBItemBLine.SelectedValue
-        DCBItemBLine.Text = DCBItemBLine.SelectedItem.ToString
+        DCBItemBLine.Text = DCBItemBLine.GetItemText(DCBItemBLine.SelectedItem)
         ' &H80000005 maps to the system window background colour.
         DCBItemBLine.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
         If Not IsNt(Cd_conto) Then
@@ -407,7 +407,7 @@ canc:
     Private Sub DCbItemB_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DCBItemB.SelectionChangeCommitted
         If DCBItemB.SelectedValue Is Nothing Then Exit Sub
         C_contoCp = DCBItemB.SelectedValue
-        DCBItemB.Text = DCBItemB.SelectedItem.ToString
+        DCBItemB.Text = DCBItemB.GetItemText(DCBItemB.SelectedItem)
         If Not IsNt(C_Conto) Then
             Acconti.Focus()
         End If
@@ -434,7 +434,7 @@ canc:
     Private Sub DCBItemTax_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DCBItemTax.SelectionChangeCommitted
         If DCBItemTax.SelectedValue Is Nothing Then Exit Sub
         C_ContoCp1 = DCBItemTax.SelectedValue
-        DCBItemTax.Text = DCBItemTax.SelectedItem.ToString
+        DCBItemTax.Text = DCBItemTax.GetItemText(DCBItemTax.SelectedItem)
         If Not IsNt(C_ContoCp1) Then
             Acconti1.Focus()
         End If
@@ -460,7 +460,7 @@ canc:
     Private Sub DCBItemVat_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DCBItemVat.SelectionChangeCommitted
         If DCBItemVat.SelectedValue Is Nothing Then Exit Sub
         C_contoCp2 = DCBItemVat.SelectedValue
-        DCBItemVat.Text = DCBItemVat.SelectedItem.ToString
+        DCBItemVat.Text = DCBItemVat.GetItemText(DCBItemVat.SelectedItem)
         If Not IsNt(C_contoCp2) Then
             Acconti2.Focus()
         End If

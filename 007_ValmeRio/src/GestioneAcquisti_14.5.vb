@@ -6,7 +6,7 @@ Partial Class GestioneAcquisti_14
 			Exit Sub
 		End If
 		Cd_Progetto = DCProgetto.SelectedValue
-		DCProgetto.Text = DCProgetto.SelectedItem.ToString
+		DCProgetto.Text = DCProgetto.GetItemText(DCProgetto.SelectedItem)
 		If Not IsNt(Cd_Progetto) Then
 			CaricaDCBItemBLine()
 			DCSede.Enabled = True
@@ -80,7 +80,7 @@ Partial Class GestioneAcquisti_14
 			Exit Sub
 		End If
 		C_SedeCompetenza = DCSede.SelectedValue
-		DCSede.Text = DCSede.SelectedItem.ToString
+		DCSede.Text = DCSede.GetItemText(DCSede.SelectedItem)
 		If Not IsNt(C_SedeCompetenza) Then
 			If UsaSedeAmm() = True Then
 				DCSedeAmm.Enabled = True
@@ -157,7 +157,7 @@ Partial Class GestioneAcquisti_14
 			Exit Sub
 		End If
 		C_SedeAmm = DCSedeAmm.SelectedValue
-		DCSedeAmm.Text = DCSedeAmm.SelectedItem.ToString
+		DCSedeAmm.Text = DCSedeAmm.GetItemText(DCSedeAmm.SelectedItem)
 		If Not IsNt(C_SedeAmm) Then
 			DataAcquisti.Focus()
 		End If

@@ -181,7 +181,7 @@ Partial Friend Class M_Partitadoppia_Ripartisci
 
         Else
             C_SedeC = ComboSede.SelectedValue
-            ComboSede.Text = ComboSede.SelectedItem.ToString
+            ComboSede.Text = ComboSede.GetItemText(ComboSede.SelectedItem)
 
             If IsNothing.IsNt(C_SedeAmm) And Not IsNothing.IsNt(C_sedeAmmOrigine) Then
                 C_SedeAmm = C_sedeAmmOrigine
@@ -237,7 +237,7 @@ Partial Friend Class M_Partitadoppia_Ripartisci
         Else
             C_Conto = DcBItem.SelectedValue
 
-            DcBItem.Text = DcBItem.SelectedItem.ToString
+            DcBItem.Text = DcBItem.GetItemText(DcBItem.SelectedItem)
 
             ' A zero or empty account keeps focus here, so no budget lookup runs without an
             ' account.
@@ -309,7 +309,7 @@ Partial Friend Class M_Partitadoppia_Ripartisci
 
         Else
             C_ProgettoRendiconto = DcProgetto.SelectedValue
-            DcProgetto.Text = DcProgetto.SelectedItem.ToString
+            DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
 
             If Not IsNothing.IsNt(C_ProgettoRendiconto) And (C_ProgettoRendiconto > 10000001) Then
                 C_SedeC = Sede_progetto(C_ProgettoRendiconto)
@@ -332,7 +332,7 @@ Partial Friend Class M_Partitadoppia_Ripartisci
         If ComboSedeAmm.SelectedValue Is Nothing Then Exit Sub
 
         C_SedeAmm = ComboSedeAmm.SelectedValue
-        ComboSedeAmm.Text = ComboSedeAmm.SelectedItem.ToString
+        ComboSedeAmm.Text = ComboSedeAmm.GetItemText(ComboSedeAmm.SelectedItem)
         If Not IsNothing.IsNt(C_SedeAmm) Then
             DcBItem.Focus()
         End If

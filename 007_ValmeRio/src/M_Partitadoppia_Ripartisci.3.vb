@@ -408,7 +408,7 @@ Partial Friend Class M_Partitadoppia_Ripartisci
         End If
         ' The selected value is stored as a Double, so it must be numeric.
         C_Contatto = DataCombo2.SelectedValue
-        DataCombo2.Text = DataCombo2.SelectedItem.ToString
+        DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
 
         If Not IsNt(C_Conto) Then
             If F_UsaBadge(C_Conto) Then

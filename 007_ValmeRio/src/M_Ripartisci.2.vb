@@ -293,7 +293,7 @@ ErrN:
         ' Guard against a commit with no item selected before the value is read.
         If ComboSede.SelectedValue Is Nothing Then Exit Sub
         C_SedeC = ComboSede.SelectedValue
-        ComboSede.Text = ComboSede.SelectedItem.ToString
+        ComboSede.Text = ComboSede.GetItemText(ComboSede.SelectedItem)
         If IsNt(C_SedeAmm) And Not IsNt(C_sedeAmmOrigine) Then
             C_SedeAmm = C_sedeAmmOrigine
             ComboSedeAmm.Text = CaricaValoriControlli.CaricaValore("elencosedi", "città", "idsede", C_SedeAmm)

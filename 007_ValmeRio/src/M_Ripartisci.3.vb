@@ -12,7 +12,7 @@ Partial Friend Class M_Ripartisci
         If DcBItem.SelectedValue Is Nothing Then Exit Sub
 
         C_Conto = DcBItem.SelectedValue
-        DcBItem.Text = DcBItem.SelectedItem.ToString
+        DcBItem.Text = DcBItem.GetItemText(DcBItem.SelectedItem)
 
         If IsNt(C_Conto) Then DcBItem.Focus() : Exit Sub
 
@@ -102,7 +102,7 @@ Partial Friend Class M_Ripartisci
         If DcProgetto.SelectedValue Is Nothing Then Exit Sub
 
         C_ProgettoRendiconto = DcProgetto.SelectedValue
-        DcProgetto.Text = DcProgetto.SelectedItem.ToString
+        DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
 
 
         ' Projects with an id above 10000001 take their office of competence from the project. Any
@@ -142,7 +142,7 @@ Partial Friend Class M_Ripartisci
         If ComboSedeAmm.SelectedValue Is Nothing Then Exit Sub
 
         C_SedeAmm = ComboSedeAmm.SelectedValue
-        ComboSedeAmm.Text = ComboSedeAmm.SelectedItem.ToString
+        ComboSedeAmm.Text = ComboSedeAmm.GetItemText(ComboSedeAmm.SelectedItem)
 
         If Not IsNt(C_SedeAmm) Then DcBItem.Focus()
 
@@ -475,7 +475,7 @@ Partial Friend Class M_Ripartisci
         If DataCombo2.SelectedValue Is Nothing Then Exit Sub
 
         C_Contatto = DataCombo2.SelectedValue
-        DataCombo2.Text = DataCombo2.SelectedItem.ToString
+        DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
 
 
         If Not IsNt(C_Conto) Then

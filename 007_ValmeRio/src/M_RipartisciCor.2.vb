@@ -156,7 +156,7 @@ Partial Friend Class M_RipartisciCor
 	Private Sub ComboSede_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboSede.SelectionChangeCommitted
 		If ComboSede.SelectedValue Is Nothing Then Exit Sub
 		C_SedeC = CDbl(ComboSede.SelectedValue)
-		ComboSede.Text = ComboSede.SelectedItem.ToString
+		ComboSede.Text = ComboSede.GetItemText(ComboSede.SelectedItem)
 		' Same rule as for a project: only an unset administrative office is filled from the
 		' office.
 		If IsNt(C_SedeAmm) And IsNt(C_SedeC) = False Then C_SedeAmm = C_SedeC
@@ -207,7 +207,7 @@ Partial Friend Class M_RipartisciCor
 	Private Sub DataCombo1_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DataCombo1.SelectionChangeCommitted
         If DataCombo1.SelectedValue Is Nothing Then Return
         C_ContoOrigine = CDbl(DataCombo1.SelectedValue)
-        DataCombo1.Text = CStr(DataCombo1.SelectedItem.ToString)
+        DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem)
         If IsNt(C_ContoOrigine) Then
             DataCombo1.Focus()
             Exit Sub
@@ -257,7 +257,7 @@ Partial Friend Class M_RipartisciCor
 	Private Sub DataCombo3_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DataCombo3.SelectionChangeCommitted
         If DataCombo3.SelectedValue Is Nothing Then Return
         C_IdGruppo = CDbl(DataCombo3.SelectedValue)
-        DataCombo3.Text = CStr(DataCombo3.SelectedItem.ToString)
+        DataCombo3.Text = DataCombo3.GetItemText(DataCombo3.SelectedItem)
         Data.Focus()
     End Sub
 
@@ -302,7 +302,7 @@ Partial Friend Class M_RipartisciCor
 	Private Sub DCBItem_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DcBItem.SelectionChangeCommitted
         If DcBItem.SelectedValue Is Nothing Then Return
         C_Conto = CDbl(DcBItem.SelectedValue)
-        DcBItem.Text = CStr(DcBItem.SelectedItem.ToString)
+        DcBItem.Text = DcBItem.GetItemText(DcBItem.SelectedItem)
         If IsNt(C_Conto) Then
             DcBItem.Focus()
             Exit Sub
@@ -350,7 +350,7 @@ Partial Friend Class M_RipartisciCor
 	Private Sub DcProgetto_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DcProgetto.SelectionChangeCommitted
         If DcProgetto.SelectedValue Is Nothing Then Return
         C_ProgettoRendiconto = CDbl(DcProgetto.SelectedValue)
-        DcProgetto.Text = CStr(DcProgetto.SelectedItem.ToString)
+        DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
         If IsNt(C_ProgettoRendiconto) = False And C_ProgettoRendiconto > 10000001 Then
             C_SedeC = Sede_progetto(C_ProgettoRendiconto)
             If IsNt(C_SedeC) = False Then
@@ -370,7 +370,7 @@ Partial Friend Class M_RipartisciCor
     Private Sub ComboSedeAmm_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboSedeAmm.SelectionChangeCommitted
         If ComboSedeAmm.SelectedValue Is Nothing Then Return
         C_SedeAmm = CDbl(ComboSedeAmm.SelectedValue)
-        ComboSedeAmm.Text = CStr(ComboSedeAmm.SelectedItem.ToString)
+        ComboSedeAmm.Text = ComboSedeAmm.GetItemText(ComboSedeAmm.SelectedItem)
         If IsNt(C_SedeAmm) = False Then
             DcBItem.Focus()
         End If

@@ -350,7 +350,7 @@ Partial Friend Class M_RipartisciCor
 		If DataCombo2.SelectedValue Is Nothing Then Exit Sub
 		
 		C_Contatto = DataCombo2.SelectedValue
-		DataCombo2.Text = DataCombo2.SelectedItem.ToString
+		DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
 		On Error Resume Next
 		
 		' The chosen contact is kept only when the account uses badges; otherwise contact and

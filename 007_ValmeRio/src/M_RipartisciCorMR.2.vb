@@ -262,7 +262,7 @@ L0:
         If ComboSede.SelectedValue Is Nothing Then Exit Sub
 
         C_SedeC = Me.ComboSede.SelectedValue
-        Me.ComboSede.Text = Me.ComboSede.SelectedItem.ToString
+        Me.ComboSede.Text = Me.ComboSede.GetItemText(Me.ComboSede.SelectedItem)
 
         ' Same rule: the office of competence fills the administrative office only when that is
         ' still empty.
@@ -357,7 +357,7 @@ L0:
         If DcBItem.SelectedValue Is Nothing Then Exit Sub
 
         C_Conto = DcBItem.SelectedValue
-        DcBItem.Text = DcBItem.SelectedItem.ToString
+        DcBItem.Text = DcBItem.GetItemText(DcBItem.SelectedItem)
 
         If IsNothing.IsNt(C_Conto) Then
             DcBItem.Focus()
@@ -399,7 +399,7 @@ L0:
         If DcProgetto.SelectedValue Is Nothing Then Exit Sub
 
         C_ProgettoRendiconto = DcProgetto.SelectedValue
-        DcProgetto.Text = DcProgetto.SelectedItem.ToString
+        DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
 
         ' Same project rules as on Enter: above 10000001 sets the offices, and exactly 10000001
         ' only reloads the accounts.

@@ -25,7 +25,7 @@ Partial Friend Class M_RipartisciCorMR
 
         C_SedeAmm = ComboSedeAmm.SelectedValue
 
-        ComboSedeAmm.Text = ComboSedeAmm.SelectedItem.ToString
+        ComboSedeAmm.Text = ComboSedeAmm.GetItemText(ComboSedeAmm.SelectedItem)
         ' Focus moves on only when a site is set.
         If Not IsNt(C_SedeAmm) Then DcBItem.Focus()
     End Sub
@@ -172,7 +172,7 @@ Partial Friend Class M_RipartisciCorMR
 
         C_Contatto = DataCombo2.SelectedValue
 
-        DataCombo2.Text = DataCombo2.SelectedItem.ToString
+        DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
 
         On Error Resume Next
         ' A contact is kept only for accounts that use badges. Otherwise contact and badge are

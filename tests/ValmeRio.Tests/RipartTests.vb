@@ -70,6 +70,9 @@ Public Class RipartTests
         Assert.Equal("300,00", Controllo(f, "TotaleOriginale").Text)
         Scegli(f, "DcProgetto", 10000002)
         Scegli(f, "ComboSede", 2)
+        ' The chosen project and office show by their names, as a user sees the choice.
+        Assert.Equal("Pozzi Kenya", Controllo(f, "DcProgetto").Text)
+        Assert.Equal("Nairobi", Controllo(f, "ComboSede").Text)
         Scegli(f, "DcBItem", 400)
         Controllo(f, "Description").Text = "Affitto Nairobi"
         Invio(f, "Description")
