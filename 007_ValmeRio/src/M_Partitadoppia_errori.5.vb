@@ -280,7 +280,6 @@ ControllaVar:
 	Private Sub Data_report_Enter(ByVal eventSender As Object, ByVal eventArgs As System.EventArgs) Handles Data_report.Enter
 		
 		On Error Resume Next
-		C_databalance = Lines(0)
 		If Not IsDate(Data.Text) Then
 			MsgBox(S_WrongDate, MsgBoxStyle.Critical)
 			Data.Focus()
