@@ -17,7 +17,7 @@ Partial Class CespitiInserimento
         With GestisciExcel.MyXl.Application.Cells
             .Select()
             .WrapText = False
-            .VerticalAlignment = ModuliUniversali.xlCenter
+            .VerticalAlignment = Excel.Constants.xlCenter
         End With
         ' A1 lies inside the whole-sheet selection, so activating it keeps every cell selected.
         ' The font blocks below therefore apply to the whole sheet.
@@ -167,5 +167,16 @@ Partial Class CespitiInserimento
         GestisciExcel.MyXl.Application.Visible = False
     End Sub
 
+    Private Sub Salva()
+        Dim NomeFile As String
+
+        MyXl.Application.Visible = False
+        NomeFile = "Cespite" & Titolo.Text
+
+        SalvaXls(NomeFile)
+
+        Me.Cursor = Cursors.Default
+        Close_rrcd()
+    End Sub
 
 End Class

@@ -98,7 +98,7 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
     ''' </summary>
     Private Sub DCIrpef0_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DCIrpef0.SelectionChangeCommitted
         With DCIrpef0
-            If IsNothing(.SelectedValue) Then Exit Sub
+            If Information.IsNothing(.SelectedValue) Then Exit Sub
             ArrContoIrpef0 = .SelectedValue
             .Text = .SelectedItem.ToString
             SalvataggioIrpefTemp(0)
@@ -174,7 +174,7 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
     End Sub
     Private Sub DCIrpef1_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DCIrpef1.SelectionChangeCommitted
         With DCIrpef1
-            If IsNothing(.SelectedValue) Then Exit Sub
+            If Information.IsNothing(.SelectedValue) Then Exit Sub
             ArrContoIrpef1 = .SelectedValue
             .Text = .SelectedItem.ToString
             SalvataggioIrpefTemp(1)
@@ -228,7 +228,7 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
     End Sub
     Private Sub DCIrpef2_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DCIrpef2.SelectionChangeCommitted
         With DCIrpef2
-            If IsNothing(.SelectedValue) Then Exit Sub
+            If Information.IsNothing(.SelectedValue) Then Exit Sub
             ArrContoIrpef2 = .SelectedValue
             .Text = .SelectedItem.ToString
             SalvataggioIrpefTemp(2)
@@ -283,7 +283,7 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
     End Sub
     Private Sub DCIrpef3_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DCIrpef3.SelectionChangeCommitted
         With DCIrpef3
-            If IsNothing(.SelectedValue) Then Exit Sub
+            If Information.IsNothing(.SelectedValue) Then Exit Sub
             ArrContoIrpef3 = .SelectedValue
             .Text = .SelectedItem.ToString
             SalvataggioIrpefTemp(3)
@@ -338,7 +338,7 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
     End Sub
     Private Sub DCIrpef4_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DCIrpef4.SelectionChangeCommitted
         With DCIrpef4
-            If IsNothing(.SelectedValue) Then Exit Sub
+            If Information.IsNothing(.SelectedValue) Then Exit Sub
             ArrContoIrpef4 = .SelectedValue
             .Text = .SelectedItem.ToString
             SalvataggioIrpefTemp(4)
@@ -393,7 +393,7 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
     End Sub
     Private Sub DCIrpef5_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DCIrpef5.SelectionChangeCommitted
         With DCIrpef5
-            If IsNothing(.SelectedValue) Then Exit Sub
+            If Information.IsNothing(.SelectedValue) Then Exit Sub
             ArrContoIrpef5 = .SelectedValue
             .Text = .SelectedItem.ToString
             SalvataggioIrpefTemp(5)
@@ -448,7 +448,7 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
     End Sub
     Private Sub DCIrpef6_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DCIrpef6.SelectionChangeCommitted
         With DCIrpef6
-            If IsNothing(.SelectedValue) Then Exit Sub
+            If Information.IsNothing(.SelectedValue) Then Exit Sub
             ArrContoIrpef6 = .SelectedValue
             .Text = .SelectedItem.ToString
             SalvataggioIrpefTemp(6)

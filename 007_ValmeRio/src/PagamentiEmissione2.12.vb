@@ -115,7 +115,7 @@ Partial Friend Class PagamentiEmissione2
                     NumeroFattura = FillR(NumeroFattura, 24)
                     ' Appends the invoice date as two-digit day, two-digit month and the last two
                     ' digits of the year, so the reference is 30 characters long.
-                    NumeroFattura = NumeroFattura & FormatIntZero(Day(rrcdPag.Fields("MaxDataFatt").Value), 2, "0") & FormatIntZero(Month(rrcdPag.Fields("MaxDataFatt").Value), 2, "0") & Right(FormatIntZero(Year(rrcdPag.Fields("MaxDataFatt").Value), 4, "0"), 2)
+                    NumeroFattura = NumeroFattura & FormatIntZero(Day(rrcdPag.Fields("MaxDataFatt").Value), 2, "0") & FormatIntZero(Month(rrcdPag.Fields("MaxDataFatt").Value), 2, "0") & Strings.Right(FormatIntZero(Year(rrcdPag.Fields("MaxDataFatt").Value), 4, "0"), 2)
                 Else
                     If IsNothing.IsNt(rrcdPag.Fields("MaxDataFatt").Value) = False Then
                         Stringa = "Fatt.sino al " & Trim(rrcdPag.Fields("MaxDataFatt").Value)
@@ -131,7 +131,7 @@ Partial Friend Class PagamentiEmissione2
                         Dim Lunghezza As Integer
                         Lunghezza = Len(Stringa)
                         If Lunghezza > 24 Then
-                            Stringa = Left(Stringa, 24)
+                            Stringa = Strings.Left(Stringa, 24)
                             NumeroFattura = Stringa
                         Else
                             Stringa = Stringa & Space(24 - Lunghezza)

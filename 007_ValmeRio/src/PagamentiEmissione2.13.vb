@@ -142,7 +142,7 @@ Partial Friend Class PagamentiEmissione2
                     NumeroFattura = FillR(NumeroFattura, 24)
                     ' Invoice text: the number padded to 24 characters, then day, month and
                     ' two-digit year, for 30 characters in all.
-                    NumeroFattura = NumeroFattura & FormatIntZero(Day(rrcdPag.Fields("MaxDataFatt").Value), 2, "0") & FormatIntZero(Month(rrcdPag.Fields("MaxDataFatt").Value), 2, "0") & Right(FormatIntZero(Year(rrcdPag.Fields("MaxDataFatt").Value), 4, "0"), 2)
+                    NumeroFattura = NumeroFattura & FormatIntZero(Day(rrcdPag.Fields("MaxDataFatt").Value), 2, "0") & FormatIntZero(Month(rrcdPag.Fields("MaxDataFatt").Value), 2, "0") & Strings.Right(FormatIntZero(Year(rrcdPag.Fields("MaxDataFatt").Value), 4, "0"), 2)
                 Else
                     If Not IsNt(rrcdPag.Fields("MaxDataFatt").Value) Then
                         Stringa = "Fatt.sino al " & Trim(rrcdPag.Fields("MaxDataFatt").Value)
@@ -155,7 +155,7 @@ Partial Friend Class PagamentiEmissione2
                         Stringa = Trim(rrcdPag.Fields("Note").Value)
                         Dim xlen As Integer = Len(Stringa)
                         If xlen > 24 Then
-                            Stringa = Left(Stringa, 24)
+                            Stringa = Strings.Left(Stringa, 24)
                             NumeroFattura = Stringa
                         Else
                             Stringa = Stringa & Space(24 - xlen)

@@ -118,7 +118,7 @@ Partial Friend Class PagamentiEmissione4
                     NumeroFattura = Stringa
 
                     NumeroFattura = FillR(NumeroFattura, 24)
-                    NumeroFattura = NumeroFattura & FormatIntZero(Day(rrcdPag.Fields("MaxDataFatt").Value), 2, "0") & FormatIntZero(Month(rrcdPag.Fields("MaxDataFatt").Value), 2, "0") & Right(FormatIntZero(Year(rrcdPag.Fields("MaxDataFatt").Value), 4, "0"), 2)
+                    NumeroFattura = NumeroFattura & FormatIntZero(Day(rrcdPag.Fields("MaxDataFatt").Value), 2, "0") & FormatIntZero(Month(rrcdPag.Fields("MaxDataFatt").Value), 2, "0") & Strings.Right(FormatIntZero(Year(rrcdPag.Fields("MaxDataFatt").Value), 4, "0"), 2)
                 Else
                     If Not IsNt(rrcdPag.Fields("MaxDataFatt").Value) Then
                         Stringa = "Fatt.sino al " & Trim(rrcdPag.Fields("MaxDataFatt").Value)
@@ -290,7 +290,7 @@ Err_EmissioneEstero:
                     NumeroFattura = Stringa
 
                     NumeroFattura = FillR(NumeroFattura, 24)
-                    NumeroFattura = NumeroFattura & FormatIntZero(Day(rrcdPag.Fields("MaxDataFatt").Value), 2, "0") & FormatIntZero(Month(rrcdPag.Fields("MaxDataFatt").Value), 2, "0") & Right(FormatIntZero(Year(rrcdPag.Fields("MaxDataFatt").Value), 4, "0"), 2)
+                    NumeroFattura = NumeroFattura & FormatIntZero(Day(rrcdPag.Fields("MaxDataFatt").Value), 2, "0") & FormatIntZero(Month(rrcdPag.Fields("MaxDataFatt").Value), 2, "0") & Strings.Right(FormatIntZero(Year(rrcdPag.Fields("MaxDataFatt").Value), 4, "0"), 2)
                 End If
                 TotaleDistinta.Text = Tot
             End If

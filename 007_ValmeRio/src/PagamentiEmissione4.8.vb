@@ -568,12 +568,12 @@ L0:
 		
 		If Id_SedeGlobale = 1 Then
 			If Not IsNothing.IsNt(C_sedeCom) Then
-				StringaDcValute = CaricaValoriControlli.StringaCaricaValute(C_sedeCom)
+				StringaDcValute = ValutaIdeale.StringaCaricaValute(C_sedeCom)
 			Else
-				StringaDcValute = CaricaValoriControlli.StringaCaricaValute(1)
+				StringaDcValute = ValutaIdeale.StringaCaricaValute(1)
 			End If
 		Else
-			StringaDcValute = CaricaValoriControlli.StringaCaricaValute(Id_SedeGlobale)
+			StringaDcValute = ValutaIdeale.StringaCaricaValute(Id_SedeGlobale)
 		End If
 		
 	End Function

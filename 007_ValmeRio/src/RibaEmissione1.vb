@@ -679,7 +679,7 @@ Friend Class RibaEmissione1
             .REFE = Mid(StringaDistinta, 1, 20)
             .filler17 = Space(6)
             .REFF = FormatIntZero(QuanteRiba, 7, "0")
-            .REFG = 0
+            .REFG = CStr(0).ToCharArray
             ' The file total is read back from TotaleDistinta in cents. For example, 250.75 gives
             ' 25075, padded to 15 digits.
             variabile = Int(CDbl(TotaleDistinta.Text) * 100)

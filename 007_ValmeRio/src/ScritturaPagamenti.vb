@@ -347,7 +347,7 @@ Module ScritturaPagamenti
             .REFE = Mid(StringaDistinta, 1, 20)
             .filler17 = Space(6)
             .REFF = FormatIntZero(QuantePagamento, 7, "0")
-            .REFG = 0
+            .REFG = CStr(0).ToCharArray
             Dim Appoggio As Double
             Dim Stringa As String
             ' The total is written in cents and truncated, not rounded. For example, 1500.456
