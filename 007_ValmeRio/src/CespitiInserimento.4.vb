@@ -179,4 +179,39 @@ Partial Class CespitiInserimento
         Close_rrcd()
     End Sub
 
+    Private Sub Datatransazione_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles DataTransazione.KeyPress
+        Dim Cancel As Boolean
+        Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
+        Dim appoggio As String
+
+        If KeyAscii = System.Windows.Forms.Keys.Return Or KeyAscii = System.Windows.Forms.Keys.Tab Then
+            appoggio = DataTransazione.Text
+            Call Formatta_data(appoggio, Cancel)
+            If Cancel = False And IsNt(appoggio) = False Then
+                With DataTransazione
+                    .Select(0, Len(.Text))
+                End With
+                DataTransazione.Focus()
+            ElseIf Cancel = True Then
+                DataTransazione.Text = appoggio
+                If CDate(DataTransazione.Text) < LaDataDef Then
+                    DataTransazione.Text = ""
+                Else
+                    DcProgettoL.Focus()
+                End If
+            End If
+        End If
+
+        eventArgs.KeyChar = Chr(KeyAscii)
+        If KeyAscii = 0 Then
+            eventArgs.Handled = True
+        End If
+    End Sub
+
+    Private Sub Datatransazione_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DataTransazione.Enter
+        With DataTransazione
+            .Select(0, Len(.Text))
+        End With
+    End Sub
+
 End Class
