@@ -40,4 +40,15 @@ Public Class PagheTests
         Azienda.Evento(data, "OnKeyPress", New KeyPressEventArgs(ChrW(13)))
         Assert.Equal("", data.Text)
     End Sub
+    <Fact>
+    Public Sub BustaLocaleCorrezioneDataSenzaDipendente()
+        Azienda.Campo("VariabiliComuni", "Id_Busta") = 1
+        Dim f = Apri("GestioneBustePagaLocoCorrezione_14")
+        Dim data = CType(Controllo(f, "databusta"), TextBox)
+        data.Text = "15032024"
+        Dim messaggi = Azienda.ModaliChiuse(Sub() Azienda.Evento(data, "OnKeyPress", New KeyPressEventArgs(ChrW(13))))
+        Assert.Contains(CStr(Azienda.Chiama("ModuleTraduzioni", "S_NonCompleto")), messaggi)
+        Assert.True(f.Visible)
+        Assert.Equal("15032024", data.Text)
+    End Sub
 End Class
