@@ -80,7 +80,7 @@ Partial Class Personale
         ' Each filter block adds WHERE when the text has none yet and then jumps past the " and ",
         ' so only the first condition opens the clause and the rest are joined with and. The ids
         ' go into the SQL text as plain numbers.
-        If Not Information.IsNothing(C_Progetto) Then
+        If Not IsNothing.IsNt(C_Progetto) Then
             If InStr(1, sql, "WHERE") Then
             Else
                 sql += vbCrLf & " WHERE "
@@ -91,7 +91,7 @@ AMG:
             sql += vbCrLf & " P.idProgetto=" & C_Progetto
         End If
 
-        If Not Information.IsNothing(C_Sede) Then
+        If Not IsNothing.IsNt(C_Sede) Then
             If InStr(1, sql, "WHERE") Then
             Else
                 sql += vbCrLf & " WHERE "
@@ -105,7 +105,7 @@ RUO:
 
         ' Val reads only the leading number: "2021" and "2021a" both give 2021, while empty or
         ' non-numeric text gives 0 and filters on P.anno=0.
-        If Not Information.IsNothing(Anno) Then
+        If Not IsNothing.IsNt(Anno) Then
 
             If InStr(1, sql, "WHERE") Then
             Else
@@ -118,7 +118,7 @@ ERT:
         End If
 
 
-        If Not Information.IsNothing(C_Contatto1) Then
+        If Not IsNothing.IsNt(C_Contatto1) Then
             If InStr(1, sql, "WHERE") Then
             Else
                 sql += vbCrLf & " WHERE "
@@ -304,7 +304,7 @@ ZXC:
 
         ' If the reloaded list is shorter than the saved positions, the failing assignment is
         ' skipped and the grid keeps its default scroll.
-        If Not Information.IsNothing(PosDgv1) Then
+        If Not IsNothing.IsNt(PosDgv1) Then
 
 
             DataGrid1.FirstDisplayedScrollingRowIndex = PosStart1

@@ -439,4 +439,199 @@ Partial Friend Class Personale
         ' and shows as 1.200,75 under comma-decimal settings.
         Importo.Text = FormatNumber(CDbl(Importo.Text) + 0 + (CDbl(Mese11.Text) + 0))
     End Sub
+
+    Private Sub Personale_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Me.Load
+        On Error Resume Next
+        TraduciFormPersonale()
+        CaricaCBProject(DcProgetto, False)
+        CaricaCBSedi(ComboSede)
+        CaricaCB(DataCombo1, "SELECT IdFunzione, DescrizioneFunzione FROM funzione ORDER BY DescrizioneFunzione", "DescrizioneFunzione", "IdFunzione")
+        CaricaCB(DataCombo2, "SELECT IdTipoContributo, TipoContributo FROM tipocontributo ORDER BY TipoContributo", "TipoContributo", "IdTipoContributo")
+        CaricaCBStaff(DataCombo3)
+        CaricaCBValute(DCValute)
+        Id_Personale = 0
+        Ridimensiona()
+    End Sub
+
+    Private Sub Azzera()
+        Id_Personale = 0
+        C_Contatto = 0
+        C_funzione = 0
+        C_contratto = 0
+        C_Conto = 0
+        C_Valuta = 0
+        DataCombo1.Text = ""
+        DataCombo2.Text = ""
+        DataCombo3.Text = ""
+        DCBItem.Text = ""
+        DCValute.Text = ""
+        DataStart.Text = ""
+        DataFine.Text = ""
+        Diaria.Text = ""
+        salario.Text = ""
+        ImportoNetto.Text = ""
+        Importo.Text = ""
+        Annullamento.CheckState = CheckState.Unchecked
+        For Each Mese As TextBox In {Mese0, Mese1, Mese2, Mese3, Mese4, Mese5, Mese6, Mese7, Mese8, Mese9, Mese10, Mese11}
+            Mese.Text = ""
+        Next
+        DataCombo3.Focus()
+    End Sub
+
+    Private Sub Command1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command1.Click
+        Azzera()
+    End Sub
+
+    Private Sub Command2_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command2.Click
+        TotAnnuo()
+        Salvataggio()
+        If Errore = 0 Then Azzera()
+    End Sub
+
+    Private Sub Command3_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command3.Click
+        If IsNt(Id_Personale) Then Exit Sub
+        If AB_Cancella = False Then
+            MsgBox(S_NonAutorizzato)
+            Exit Sub
+        End If
+        If MsgBox(S_SicuroCancella, MsgBoxStyle.YesNo + MsgBoxStyle.Question) = MsgBoxResult.Yes Then
+            Apri_Cs()
+            Dim Cancella As System.Data.SqlClient.SqlCommand = cs.CreateCommand
+            Cancella.CommandText = "delete from personale where idpersona = @IdPersona"
+            Cancella.Parameters.AddWithValue("@IdPersona", Id_Personale)
+            Cancella.ExecuteNonQuery()
+            cs.Close()
+            Azzera()
+            Ridimensiona()
+        End If
+    End Sub
+
+    Private Sub Command4_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command4.Click
+        Close_rrcd()
+        Me.Close()
+    End Sub
+
+    Private Sub DataGrid1_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataGrid1.DoubleClick
+        Visualizza()
+    End Sub
+
+    Private Sub DataGrid1_KeyUp(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles DataGrid1.KeyUp
+        If eventArgs.KeyCode = System.Windows.Forms.Keys.Return Then Visualizza()
+    End Sub
+
+    Private Sub Anno_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles Anno.KeyPress
+        If Asc(eventArgs.KeyChar) = 13 Or Asc(eventArgs.KeyChar) = 9 Then
+            eventArgs.Handled = True
+            Ridimensiona()
+            salario.Focus()
+        End If
+    End Sub
+
+    Private Sub Filtro_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DcProgetto.Enter, ComboSede.Enter, DataCombo1.Enter, DataCombo2.Enter, DataCombo3.Enter, DCBItem.Enter, DCValute.Enter, DataStart.Enter, DataFine.Enter, Diaria.Enter
+        eventSender.SelectAll()
+    End Sub
+
+    Private Sub DcProgetto_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DcProgetto.SelectionChangeCommitted
+        If DcProgetto.SelectedValue Is Nothing Then Exit Sub
+        C_Progetto = DcProgetto.SelectedValue
+        DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
+        CaricaConti()
+        Ridimensiona()
+        ComboSede.Focus()
+    End Sub
+
+    Private Sub ComboSede_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboSede.SelectionChangeCommitted
+        If ComboSede.SelectedValue Is Nothing Then Exit Sub
+        C_Sede = ComboSede.SelectedValue
+        ComboSede.Text = ComboSede.GetItemText(ComboSede.SelectedItem)
+        Ridimensiona()
+        DataCombo3.Focus()
+    End Sub
+
+    Private Sub DataCombo3_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataCombo3.SelectionChangeCommitted
+        If DataCombo3.SelectedValue Is Nothing Then Exit Sub
+        C_Contatto = DataCombo3.SelectedValue
+        DataCombo3.Text = DataCombo3.GetItemText(DataCombo3.SelectedItem)
+        DataCombo1.Focus()
+    End Sub
+
+    Private Sub DataCombo1_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataCombo1.SelectionChangeCommitted
+        If DataCombo1.SelectedValue Is Nothing Then Exit Sub
+        C_funzione = DataCombo1.SelectedValue
+        DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem)
+        DataCombo2.Focus()
+    End Sub
+
+    Private Sub DataCombo2_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataCombo2.SelectionChangeCommitted
+        If DataCombo2.SelectedValue Is Nothing Then Exit Sub
+        C_contratto = DataCombo2.SelectedValue
+        DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
+        DCBItem.Focus()
+    End Sub
+
+    Private Sub DCBItem_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DCBItem.SelectionChangeCommitted
+        If DCBItem.SelectedValue Is Nothing Then Exit Sub
+        C_Conto = DCBItem.SelectedValue
+        DCBItem.Text = DCBItem.GetItemText(DCBItem.SelectedItem)
+        DCValute.Focus()
+    End Sub
+
+    Private Sub DCValute_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DCValute.SelectionChangeCommitted
+        If DCValute.SelectedValue Is Nothing Then Exit Sub
+        C_Valuta = DCValute.SelectedValue
+        DCValute.Text = DCValute.GetItemText(DCValute.SelectedItem)
+        DataStart.Focus()
+    End Sub
+
+    Private Sub Combo_KeyPress(ByVal eventSender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DcProgetto.KeyPress, ComboSede.KeyPress, DataCombo1.KeyPress, DataCombo2.KeyPress, DataCombo3.KeyPress, DCBItem.KeyPress, DCValute.KeyPress
+        If Asc(e.KeyChar) = 13 Or Asc(e.KeyChar) = 9 Then
+            e.Handled = True
+            Me.SelectNextControl(eventSender, True, True, True, True)
+        End If
+    End Sub
+
+    Private Sub Combo_KeyUp(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles DcProgetto.KeyUp, ComboSede.KeyUp, DataCombo1.KeyUp
+        If eventArgs.KeyCode = System.Windows.Forms.Keys.Delete And eventArgs.Shift = 0 Then
+            If eventSender Is DcProgetto Then C_Progetto = 0
+            If eventSender Is ComboSede Then C_Sede = 0
+            If eventSender Is DataCombo1 Then C_funzione = 0
+            eventSender.Text = ""
+            Ridimensiona()
+        End If
+    End Sub
+
+    Private Sub Data_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles DataStart.KeyPress, DataFine.KeyPress
+        Dim Cancel As Boolean
+        Dim appoggio As String
+        If Asc(eventArgs.KeyChar) = 13 Or Asc(eventArgs.KeyChar) = 9 Then
+            eventArgs.Handled = True
+            appoggio = eventSender.Text
+            Call Formatta_data(appoggio, Cancel)
+            If Cancel = True Then
+                eventSender.Text = appoggio
+                If eventSender Is DataStart Then
+                    Anno.Text = Year(CDate(DataStart.Text))
+                    DataFine.Focus()
+                Else
+                    Anno.Focus()
+                End If
+            Else
+                eventSender.SelectAll()
+            End If
+        End If
+    End Sub
+
+    Private Sub Diaria_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles Diaria.KeyPress
+        If Asc(eventArgs.KeyChar) = 13 Or Asc(eventArgs.KeyChar) = 9 Then
+            eventArgs.Handled = True
+            If IsNumeric(Diaria.Text) Then
+                ImportoConVirgola = Diaria.Text
+                ControllaVirgola(ImportoConVirgola)
+                Diaria.Text = FormatNumber(ImportoConVirgola, 2)
+            Else
+                Diaria.Text = FormatNumber(0, 2)
+            End If
+            ImportoNetto.Focus()
+        End If
+    End Sub
 End Class
