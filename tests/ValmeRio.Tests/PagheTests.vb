@@ -40,6 +40,7 @@ Public Class PagheTests
         Azienda.Evento(data, "OnKeyPress", New KeyPressEventArgs(ChrW(13)))
         Assert.Equal("", data.Text)
     End Sub
+
     <Fact>
     Public Sub BustaLocaleCorrezioneDataSenzaDipendente()
         Azienda.Campo("VariabiliComuni", "Id_Busta") = 1
@@ -50,5 +51,21 @@ Public Class PagheTests
         Assert.Contains(CStr(Azienda.Chiama("ModuleTraduzioni", "S_NonCompleto")), messaggi)
         Assert.True(f.Visible)
         Assert.Equal("15032024", data.Text)
+    End Sub
+
+    <Fact>
+    Public Sub PartitarioMostraIMovimentiDopoLaChiusura()
+        Azienda.Sql(Ditta.Db, "insert into contatti (IdContatto, NomeSocietà, Badge, IdTipoAnagrafica) values (41, @p0, @p1, 2)", "Ferramenta Bianchi", "F41")
+        For Each riga In {New Object() {9001, New Date(2023, 6, 1), 300}, New Object() {9002, New Date(2024, 2, 1), 120}}
+            Azienda.Sql(Ditta.Db, "insert into partitadoppia (NumeroTransazione, DataTransazione, IDContatto, IdConto, EuroDepositi, EuroPrelievi, ImportoDepositi, ImportoPrelievi, idprogettorendiconto, IdValuta, IdSede, idsedecompetenza, Description) values (@p0, @p1, 41, 100, @p2, 0, @p2, 0, 10000001, 1001, 1, 1, @p3)", riga(0), riga(1), riga(2), "Fattura")
+        Next
+        Azienda.Campo("VariabiliComuni", "Id_Fornitore") = 41
+        Dim f = Apri("Partitario")
+        Dim griglia = CType(Controllo(f, "DataGrid1"), DataGridView)
+        Assert.Equal("Ferramenta Bianchi", Controllo(f, "Nomesocieta").Text)
+        Assert.Equal({9002}, griglia.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) CInt(r.Cells("NumeroTransazione").Value)))
+        CType(Controllo(f, "Check3"), CheckBox).Checked = True
+        Assert.Equal({9001, 9002}, griglia.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) CInt(r.Cells("NumeroTransazione").Value)))
+        Assert.Equal(420D, CDec(griglia.Rows(1).Cells("Saldo").Value))
     End Sub
 End Class
