@@ -68,4 +68,14 @@ Public Class PagheTests
         Assert.Equal({9001, 9002}, griglia.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) CInt(r.Cells("NumeroTransazione").Value)))
         Assert.Equal(420D, CDec(griglia.Rows(1).Cells("Saldo").Value))
     End Sub
+
+    <Fact>
+    Public Sub RegistrazionePagamentiRifiutaUnaDataChiusa()
+        Dim f = Apri("ScadenziariRegistrazionePagamenti")
+        Controllo(f, "Iddata").Text = "15/03/2023"
+        Controllo(f, "Data_report").Text = "15/03/2023"
+        Dim prima = Azienda.Sql(Ditta.Db, "select count(*) from partitadoppia").Rows(0)(0)
+        Assert.Contains(CStr(Azienda.Chiama("ModuleTraduzioni", "S_WrongDate")), Clic(f, "Command1"))
+        Assert.Equal(prima, Azienda.Sql(Ditta.Db, "select count(*) from partitadoppia").Rows(0)(0))
+    End Sub
 End Class
