@@ -1,0 +1,81 @@
+Imports System.Windows.Forms
+Imports Xunit
+
+' Payroll, payments, schedules and assets: the forms of the "paghe" area, opened the program's way.
+Public Class PagheTests
+    Inherits Contabilita
+    Implements IClassFixture(Of Azienda)
+
+    Public Sub New(ditta As Azienda)
+        MyBase.New(ditta)
+    End Sub
+
+    <Fact>
+    Public Sub ScadenziarioApreLaRegistrazioneDeiPagamenti()
+        Dim menu = Apri("Avvio_Scadenziario")
+        Clic(menu, "Command10")
+        Assert.True(Azienda.Visibile("ScadenziariRegistrazionePagamenti"))
+        Assert.False(menu.Visible)
+    End Sub
+
+    <Fact>
+    Public Sub EmissionePagamentiSoloConIlPermesso()
+        Dim menu = Apri("Avvio_Scadenziario")
+        Azienda.Campo("AbilitazioneUtente", "AB_EmettiPagamenti") = False
+        Assert.Contains(CStr(Azienda.Chiama("ModuleTraduzioni", "S_NonAutorizzato")), Clic(menu, "Command4"))
+        Assert.False(Azienda.Visibile("PagamentiEmissione"))
+        Azienda.Campo("AbilitazioneUtente", "AB_EmettiPagamenti") = True
+        Clic(menu, "Command4")
+        Assert.True(Azienda.Visibile("PagamentiEmissione"))
+    End Sub
+
+    <Fact>
+    Public Sub CespiteDataTransazioneDopoLaChiusura()
+        Dim f = Apri("CespitiInserimento")
+        Dim data = CType(Controllo(f, "DataTransazione"), TextBox)
+        data.Text = "15032024"
+        Azienda.Evento(data, "OnKeyPress", New KeyPressEventArgs(ChrW(13)))
+        Assert.Equal("15/03/2024", data.Text)
+        data.Text = "15032023"
+        Azienda.Evento(data, "OnKeyPress", New KeyPressEventArgs(ChrW(13)))
+        Assert.Equal("", data.Text)
+    End Sub
+
+    <Fact>
+    Public Sub BustaLocaleCorrezioneDataSenzaDipendente()
+        Azienda.Campo("VariabiliComuni", "Id_Busta") = 1
+        Dim f = Apri("GestioneBustePagaLocoCorrezione_14")
+        Dim data = CType(Controllo(f, "databusta"), TextBox)
+        data.Text = "15032024"
+        Dim messaggi = Azienda.ModaliChiuse(Sub() Azienda.Evento(data, "OnKeyPress", New KeyPressEventArgs(ChrW(13))))
+        Assert.Contains(CStr(Azienda.Chiama("ModuleTraduzioni", "S_NonCompleto")), messaggi)
+        Assert.True(f.Visible)
+        Assert.Equal("15032024", data.Text)
+    End Sub
+
+    <Fact>
+    Public Sub PartitarioMostraIMovimentiDopoLaChiusura()
+        Azienda.Sql(Ditta.Db, "insert into contatti (IdContatto, NomeSocietà, Badge, IdTipoAnagrafica) values (41, @p0, @p1, 2)", "Ferramenta Bianchi", "F41")
+        For Each riga In {New Object() {9001, New Date(2023, 6, 1), 300}, New Object() {9002, New Date(2024, 2, 1), 120}}
+            Azienda.Sql(Ditta.Db, "insert into partitadoppia (NumeroTransazione, DataTransazione, IDContatto, IdConto, EuroDepositi, EuroPrelievi, ImportoDepositi, ImportoPrelievi, idprogettorendiconto, IdValuta, IdSede, idsedecompetenza, Description) values (@p0, @p1, 41, 100, @p2, 0, @p2, 0, 10000001, 1001, 1, 1, @p3)", riga(0), riga(1), riga(2), "Fattura")
+        Next
+        Azienda.Campo("VariabiliComuni", "Id_Fornitore") = 41
+        Dim f = Apri("Partitario")
+        Dim griglia = CType(Controllo(f, "DataGrid1"), DataGridView)
+        Assert.Equal("Ferramenta Bianchi", Controllo(f, "Nomesocieta").Text)
+        Assert.Equal({9002}, griglia.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) CInt(r.Cells("NumeroTransazione").Value)))
+        CType(Controllo(f, "Check3"), CheckBox).Checked = True
+        Assert.Equal({9001, 9002}, griglia.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) CInt(r.Cells("NumeroTransazione").Value)))
+        Assert.Equal(420D, CDec(griglia.Rows(1).Cells("Saldo").Value))
+    End Sub
+
+    <Fact>
+    Public Sub RegistrazionePagamentiRifiutaUnaDataChiusa()
+        Dim f = Apri("ScadenziariRegistrazionePagamenti")
+        Controllo(f, "Iddata").Text = "15/03/2023"
+        Controllo(f, "Data_report").Text = "15/03/2023"
+        Dim prima = Azienda.Sql(Ditta.Db, "select count(*) from partitadoppia").Rows(0)(0)
+        Assert.Contains(CStr(Azienda.Chiama("ModuleTraduzioni", "S_WrongDate")), Clic(f, "Command1"))
+        Assert.Equal(prima, Azienda.Sql(Ditta.Db, "select count(*) from partitadoppia").Rows(0)(0))
+    End Sub
+End Class
