@@ -325,7 +325,7 @@ Partial Module GestioneBilanci
          sql = "select * from partitadoppiaCollegate"
          sql = sql & vbCrLf & " where numerotransazione = " & N_Trans1
          sql = sql & vbCrLf & " and  idsede = " & Id_SedeGlobale
-         .Open(sql, cn, adOpenKeyset, adLockPessimistic)
+         .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
          If .EOF = True Then
             .AddNew()
             .Fields("idsede").Value = Id_SedeGlobale

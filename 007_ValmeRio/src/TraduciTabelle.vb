@@ -91,7 +91,7 @@ Partial Friend Class TraduciTabelle
 
         ' PosStart1 and PosDgv1 hold the scroll position and row recorded by the cell events. On
         ' the first load both are 0, so the top row is selected.
-        If IsNothing(PosDgv1) = False Then
+        If Information.IsNothing(PosDgv1) = False Then
 
             DataGrid1.FirstDisplayedScrollingRowIndex = PosStart1
             DataGrid1.Rows(DataGrid1.FirstDisplayedScrollingRowIndex).Selected = False
@@ -140,7 +140,7 @@ Partial Friend Class TraduciTabelle
     End Sub
 
     Private Sub DataGrid1_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGrid1.CellClick
-        If IsNothing(DataGrid1.Rows.Count) = True Then Exit Sub
+        If Information.IsNothing(DataGrid1.Rows.Count) = True Then Exit Sub
 
         PosStart1 = DataGrid1.FirstDisplayedScrollingRowIndex
 
@@ -154,7 +154,7 @@ Partial Friend Class TraduciTabelle
 
     Private Sub DataGrid1_CellEndEdit(sender As Object, e As DataGridViewCellEventArgs) Handles DataGrid1.CellEndEdit
 
-        If IsNothing(N_Riga) = False Then
+        If Information.IsNothing(N_Riga) = False Then
 
             With rrcd1
 
@@ -166,11 +166,11 @@ Partial Friend Class TraduciTabelle
 
                     ' Only the five language columns are copied, and a cell whose Value is Nothing
                     ' leaves that field as stored.
-                    If IsNothing(DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("Italiano").Value) = False Then .Fields("Italiano").Value = DataGrid1.Rows(PosDgv1).Cells("Italiano").Value
-                    If IsNothing(DataGrid1.Rows(PosDgv1).Cells("Inglese").Value) = False Then .Fields("Inglese").Value = DataGrid1.Rows(PosDgv1).Cells("Inglese").Value
-                    If IsNothing(DataGrid1.Rows(PosDgv1).Cells("Francese").Value) = False Then .Fields("Francese").Value = DataGrid1.Rows(PosDgv1).Cells("Francese").Value
-                    If IsNothing(DataGrid1.Rows(PosDgv1).Cells("Spagnolo").Value) = False Then .Fields("Spagnolo").Value = DataGrid1.Rows(PosDgv1).Cells("Spagnolo").Value
-                    If IsNothing(DataGrid1.Rows(PosDgv1).Cells("Portoghese").Value) = False Then .Fields("Portoghese").Value = DataGrid1.Rows(PosDgv1).Cells("Portoghese").Value
+                    If Information.IsNothing(DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("Italiano").Value) = False Then .Fields("Italiano").Value = DataGrid1.Rows(PosDgv1).Cells("Italiano").Value
+                    If Information.IsNothing(DataGrid1.Rows(PosDgv1).Cells("Inglese").Value) = False Then .Fields("Inglese").Value = DataGrid1.Rows(PosDgv1).Cells("Inglese").Value
+                    If Information.IsNothing(DataGrid1.Rows(PosDgv1).Cells("Francese").Value) = False Then .Fields("Francese").Value = DataGrid1.Rows(PosDgv1).Cells("Francese").Value
+                    If Information.IsNothing(DataGrid1.Rows(PosDgv1).Cells("Spagnolo").Value) = False Then .Fields("Spagnolo").Value = DataGrid1.Rows(PosDgv1).Cells("Spagnolo").Value
+                    If Information.IsNothing(DataGrid1.Rows(PosDgv1).Cells("Portoghese").Value) = False Then .Fields("Portoghese").Value = DataGrid1.Rows(PosDgv1).Cells("Portoghese").Value
 
                     .Update()
 
@@ -188,7 +188,7 @@ Partial Friend Class TraduciTabelle
     End Sub
 
     Private Sub DataGrid1_CellEnter(sender As Object, e As DataGridViewCellEventArgs) Handles DataGrid1.CellEnter
-        If IsNothing(DataGrid1.Rows.Count) = True Then Exit Sub
+        If Information.IsNothing(DataGrid1.Rows.Count) = True Then Exit Sub
 
         PosStart1 = DataGrid1.FirstDisplayedScrollingRowIndex
 
@@ -205,7 +205,7 @@ Partial Friend Class TraduciTabelle
     ''' </summary>
     Private Sub DataGrid1_CellLeave(sender As Object, e As DataGridViewCellEventArgs) Handles DataGrid1.CellLeave
 
-        If IsNothing(N_Riga) = False Then
+        If Information.IsNothing(N_Riga) = False Then
 
             With rrcd1
 
@@ -213,11 +213,11 @@ Partial Friend Class TraduciTabelle
 
                 If .EOF = False Then
 
-                    If IsNothing(DataGrid1.Rows(PosDgv1).Cells("Italiano").Value) = False Then .Fields("Italiano").Value = DataGrid1.Rows(PosDgv1).Cells("Italiano").Value
-                    If IsNothing(DataGrid1.Rows(PosDgv1).Cells("Inglese").Value) = False Then .Fields("Inglese").Value = DataGrid1.Rows(PosDgv1).Cells("Inglese").Value
-                    If IsNothing(DataGrid1.Rows(PosDgv1).Cells("Francese").Value) = False Then .Fields("Francese").Value = DataGrid1.Rows(PosDgv1).Cells("Francese").Value
-                    If IsNothing(DataGrid1.Rows(PosDgv1).Cells("Spagnolo").Value) = False Then .Fields("Spagnolo").Value = DataGrid1.Rows(PosDgv1).Cells("Spagnolo").Value
-                    If IsNothing(DataGrid1.Rows(PosDgv1).Cells("Portoghese").Value) = False Then .Fields("Portoghese").Value = DataGrid1.Rows(PosDgv1).Cells("Portoghese").Value
+                    If Information.IsNothing(DataGrid1.Rows(PosDgv1).Cells("Italiano").Value) = False Then .Fields("Italiano").Value = DataGrid1.Rows(PosDgv1).Cells("Italiano").Value
+                    If Information.IsNothing(DataGrid1.Rows(PosDgv1).Cells("Inglese").Value) = False Then .Fields("Inglese").Value = DataGrid1.Rows(PosDgv1).Cells("Inglese").Value
+                    If Information.IsNothing(DataGrid1.Rows(PosDgv1).Cells("Francese").Value) = False Then .Fields("Francese").Value = DataGrid1.Rows(PosDgv1).Cells("Francese").Value
+                    If Information.IsNothing(DataGrid1.Rows(PosDgv1).Cells("Spagnolo").Value) = False Then .Fields("Spagnolo").Value = DataGrid1.Rows(PosDgv1).Cells("Spagnolo").Value
+                    If Information.IsNothing(DataGrid1.Rows(PosDgv1).Cells("Portoghese").Value) = False Then .Fields("Portoghese").Value = DataGrid1.Rows(PosDgv1).Cells("Portoghese").Value
 
                     .Update()
 
