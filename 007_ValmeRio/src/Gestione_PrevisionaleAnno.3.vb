@@ -360,6 +360,61 @@ Resume Next
 
     End Sub
 
+    ' The buttons of the plan: Command5 saves the row shown (Mese11's Enter leads to it), Command7
+    ' saves it again as a new row, Command3 deletes it, Command8 recalculates the rates and the
+    ' totals, Command4 opens the summary (closed with this form), Command2 closes.
+    Private Sub Command5_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command5.Click
+        If Not AB_Inserisci Then
+            MsgBox(S_NonAutorizzato)
+            Exit Sub
+        End If
+        Salvataggio()
+        Ridimensiona()
+    End Sub
+
+    Private Sub Command7_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command7.Click
+        If Not AB_Inserisci Then
+            MsgBox(S_NonAutorizzato)
+            Exit Sub
+        End If
+        C_Autonumber = 0
+        Salvataggio()
+        Ridimensiona()
+    End Sub
+
+    Private Sub Command3_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command3.Click
+        If Not AB_Cancella Then
+            MsgBox(S_NonAutorizzato)
+            Exit Sub
+        End If
+        If IsNt(C_Autonumber) Then Exit Sub
+        If MsgBox(S_Delete(), MsgBoxStyle.Question + MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
+            Apri_Cs()
+            Using Comando As New System.Data.SqlClient.SqlCommand("DELETE FROM PrevisionaleAnno WHERE IdAutonumber = @id", cs)
+                Comando.Parameters.AddWithValue("@id", C_Autonumber)
+                Comando.ExecuteNonQuery()
+            End Using
+            AzzeraDettaglio()
+            Calcola_totali()
+            Ridimensiona()
+        End If
+    End Sub
+
+    Private Sub Command8_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command8.Click
+        AggiornaTassi()
+        Calcola_totali()
+        Ridimensiona()
+    End Sub
+
+    Private Sub Command4_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command4.Click
+        If IsNt(Id_Progetto) Then Exit Sub
+        Call LoadForm("Gestione_RiepilogoPrevisionale", False)
+    End Sub
+
+    Private Sub Command2_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command2.Click
+        Close()
+    End Sub
+
     Private Sub DCBitemOng_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DcBitemOng.Enter
 
         ' The recovery account is reset to 0 unless the contribution type is 3 or not set.

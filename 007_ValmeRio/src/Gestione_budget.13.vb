@@ -251,7 +251,7 @@ Partial Class Gestione_budget
 	''' <summary>
 	''' Has no Handles clause, so it runs only if attached elsewhere.
 	''' </summary>
-	Private Sub Budget_2_5_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+	Private Sub Budget_2_5_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Budget_2_5.Enter
 		On Error Resume Next
 		Calcola_totali()
 		With Budget_2_5
