@@ -445,7 +445,7 @@ Resume Next
         If DcBitemOng.SelectedValue Is Nothing Then Exit Sub
 
         C_ContoRec = CDbl(DcBitemOng.SelectedValue)
-        DcBitemOng.Text = DcBitemOng.SelectedItem.ToString()
+        DcBitemOng.Text = DcBitemOng.GetItemText(DcBitemOng.SelectedItem)
         DCTipoContributo.Focus()
     End Sub
     Private Sub DCBItem_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DCBItem.Enter
@@ -472,7 +472,7 @@ Resume Next
         If DCBItem.SelectedValue Is Nothing Then Exit Sub
 
         C_Conto = CDbl(DCBItem.SelectedValue)
-        DCBItem.Text = DCBItem.SelectedItem.ToString()
+        DCBItem.Text = DCBItem.GetItemText(DCBItem.SelectedItem)
         DCTipoContributo.Focus()
     End Sub
 
@@ -481,7 +481,7 @@ Resume Next
         If DCValute.SelectedValue Is Nothing Then Exit Sub
 
         C_Valuta = CDbl(DCValute.SelectedValue)
-        DCValute.Text = DCValute.SelectedItem.ToString()
+        DCValute.Text = DCValute.GetItemText(DCValute.SelectedItem)
         Mese0.Focus()
 
 
@@ -501,7 +501,7 @@ Resume Next
     Private Sub DCSede_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles DCSede.SelectionChangeCommitted
         If DCSede.SelectedValue Is Nothing Then Exit Sub
         C_SedeCompetenza = CDbl(DCSede.SelectedValue)
-        DCSede.Text = DCSede.SelectedItem.ToString()
+        DCSede.Text = DCSede.GetItemText(DCSede.SelectedItem)
         If Not IsNt(C_SedeCompetenza) Then
             ' Type 3 goes next to the recovery account combo; every other type goes straight to
             ' the currency.

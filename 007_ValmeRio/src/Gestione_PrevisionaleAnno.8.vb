@@ -368,7 +368,7 @@ Partial Friend Class Gestione_PrevisionaleAnno
         End If
         ' CDbl throws if the selected value is not numeric; this handler has no error trap.
         C_tipocontributo = CDbl(DCTipoContributo.SelectedValue)
-        DCTipoContributo.Text = DCTipoContributo.SelectedItem.ToString
+        DCTipoContributo.Text = DCTipoContributo.GetItemText(DCTipoContributo.SelectedItem)
         ' After a committed choice, focus moves on to DCSede, matching the Enter/Tab behaviour
         ' below.
         DCSede.Focus()
