@@ -438,4 +438,34 @@ L0:
         Resume Next
     End Sub
 
+    ''' <summary>
+    ''' Puts back the rows that Update_BudgetRapido's clean-up leaves missing: for each year of a
+    ''' project's plan, an account of the project with a budget (FirstBudget + Revisions) and no
+    ''' resource 1 row gets one at the project's own site, in its report currency, amounts at 0,
+    ''' so the budget statements that follow can fill it. For every project when IsNt(C_Progetto).
+    ''' </summary>
+    Public Sub ReLoadMissingPrev(ByVal C_Progetto As Double)
+        On Error GoTo L0
+
+        sql = "INSERT INTO PrevisionaleAnno (IdProposta, DescrizioneAttività, ANNO, IdConto, IdValuta, Tasso, IdRisorsa, idsedecompetenza)"
+        sql &= vbCrLf & " SELECT Y.IdProposta, C.NomeConto, Y.Anno, C.IdConto, P.IdValutaReport, 1, 1, P.IdSede"
+        sql &= vbCrLf & " FROM (SELECT IdProposta, Anno FROM PrevisionaleAnno GROUP BY IdProposta, Anno) AS Y"
+        sql &= vbCrLf & " INNER JOIN Progetti AS P ON P.Id = Y.IdProposta"
+        sql &= vbCrLf & " INNER JOIN conti AS C ON C.IdProgetto = Y.IdProposta"
+        sql &= vbCrLf & " WHERE (IsNull(C.FirstBudget, 0) + IsNull(C.Revisions, 0)) <> 0"
+        sql &= vbCrLf & " AND NOT EXISTS (SELECT IdConto FROM PrevisionaleAnno AS A"
+        sql &= vbCrLf & "     WHERE A.IdProposta = Y.IdProposta AND A.Anno = Y.Anno AND A.IdConto = C.IdConto AND A.IdRisorsa = 1)"
+        If Not IsNt(C_Progetto) Then sql &= vbCrLf & " AND Y.IdProposta = @IdProgetto"
+
+        Apri_Cs()
+        Dim Comando As New System.Data.SqlClient.SqlCommand(sql, cs)
+        Comando.Parameters.AddWithValue("@IdProgetto", C_Progetto)
+        Comando.ExecuteNonQuery()
+        Comando.Dispose()
+        Exit Sub
+L0:
+        SalvaInTxtComando(sql)
+        Resume Next
+    End Sub
+
 End Module
