@@ -112,10 +112,10 @@ dimmichitesei:
 		Combo7.Text = CaricaValoriControlli.CaricaValore("conti", "nomeconto", "idconto", F_AvereIntroitiLocoDonor())
 		On Error Resume Next
 
-		TblInput = CaricaValoriControlli.StringaCaricaValute(C_SedeCompetenza)
+		TblInput = StringaCaricaValute(C_SedeCompetenza)
 		' Project 10000001 takes its currency list from the global office instead of the office of
 		' competence.
-		If Not IsNt((C_ProgettoRendiconto)) And C_ProgettoRendiconto = 10000001 Then TblInput = CaricaValoriControlli.StringaCaricaValute(Id_SedeGlobale)
+		If Not IsNt((C_ProgettoRendiconto)) And C_ProgettoRendiconto = 10000001 Then TblInput = StringaCaricaValute(Id_SedeGlobale)
 		CaricaValoriControlli.CaricaCB(Me.DataCombo3, TblInput, "descrizione", "id")
 
 		On Error Resume Next
@@ -414,11 +414,11 @@ hell:
 
         Call Carica_Conti()
 
-        CaricaValoriControlli.CaricaCB(Me.DataCombo3, CaricaValoriControlli.StringaCaricaValute(C_SedeCompetenza), "descrizione", "id")
+        CaricaValoriControlli.CaricaCB(Me.DataCombo3, StringaCaricaValute(C_SedeCompetenza), "descrizione", "id")
 
         ' Runs after the office-based list, so project 10000001 ends up with the global office
         ' currencies.
-        If C_ProgettoRendiconto = 10000001 Then CaricaValoriControlli.CaricaCB(Me.DataCombo3, CaricaValoriControlli.StringaCaricaValute(Id_SedeGlobale), "descrizione", "id")
+        If C_ProgettoRendiconto = 10000001 Then CaricaValoriControlli.CaricaCB(Me.DataCombo3, StringaCaricaValute(Id_SedeGlobale), "descrizione", "id")
 
         On Error Resume Next
         Me.DataCombo3.Text = CaricaValoriControlli.CaricaValore("valute", "descrizione", "id", C_Valuta_2)

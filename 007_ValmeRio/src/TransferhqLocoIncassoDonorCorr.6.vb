@@ -59,11 +59,11 @@ Partial Class TransferhqLocoIncassoDonorCorr
         Else
             C_Valuta_2 = 0
         End If
-        CaricaValoriControlli.CaricaCB(Me.DataCombo3, CaricaValoriControlli.StringaCaricaValute(C_SedeCompetenza), "descrizione", "id")
+        CaricaValoriControlli.CaricaCB(Me.DataCombo3, StringaCaricaValute(C_SedeCompetenza), "descrizione", "id")
         ' Project 10000001 replaces the site's currency list with the list for
         ' Identificasede.Id_SedeGlobale.
         If C_ProgettoRendiconto = 10000001 Then
-            CaricaValoriControlli.CaricaCB(DataCombo3, CaricaValoriControlli.StringaCaricaValute(Identificasede.Id_SedeGlobale), "descrizione", "id")
+            CaricaValoriControlli.CaricaCB(DataCombo3, StringaCaricaValute(Identificasede.Id_SedeGlobale), "descrizione", "id")
         End If
         ' From here on, a failing lookup does not stop the method, so the recordset is still
         ' closed and the cursor restored.
@@ -100,7 +100,7 @@ Partial Class TransferhqLocoIncassoDonorCorr
             .Fields("Received").Value = Me.Grossbirr.Text
             ' This is rounded to 6 decimals, the same precision ExchangeRate is shown with when
             ' loaded.
-            .Fields("ExchangeRate").Value = Math.Round(Me.ExchangeRate.Text, 6)
+            .Fields("ExchangeRate").Value = Math.Round(CDbl(Me.ExchangeRate.Text), 6)
             If IsNothing.IsNt(Me.Numerotransazione.Text) = False Then .Fields("numerotransazione").Value = Me.Numerotransazione.Text
             .Fields("idprogetto").Value = C_ProgettoRendiconto
             ' The stored bank account is always F_ContoInvii, not the account shown in DCBanca1.

@@ -30,8 +30,8 @@ Partial Class TransfersALocoCorrezione
         ' Rate of the net currency amount to the rounded net reporting amount. Example: amount
         ' 1000, charges 20, net 490.196 gives 980 / 490.20, about 1.9992. NetTransferred must not
         ' round to zero.
-        C_tasso = (AmountInCurrency.Text - TransfersChargeValuta.Text) / Math.Round(NetTransferred.Text, 2)
-        C_Transferred = FormatNumber(Math.Round(NetTransferred.Text, 2), 2)
+        C_tasso = (AmountInCurrency.Text - TransfersChargeValuta.Text) / Math.Round(CDbl(NetTransferred.Text), 2)
+        C_Transferred = FormatNumber(Math.Round(CDbl(NetTransferred.Text), 2), 2)
         C_received = Math.Round((AmountInCurrency.Text - TransfersChargeValuta.Text), 2)
 
         'Conto spese bancarie nella valuta del conto
@@ -46,7 +46,7 @@ Partial Class TransfersALocoCorrezione
         C_Transferred = FormatNumber(AmountInCurrency.Text - TransfersChargeValuta.Text, 2)
 
         'Zero spese
-        If grossTransferred.Text = Math.Round(NetTransferred.Text, 2) Then
+        If grossTransferred.Text = Math.Round(CDbl(NetTransferred.Text), 2) Then
             ' Gross equal to the rounded net means no charges: the whole amount counts as received
             ' and the bank charge is zero.
             C_received = FormatNumber(AmountInCurrency.Text, 2)
@@ -145,7 +145,7 @@ Partial Class TransfersALocoCorrezione
             End If
             rrcd4.Fields("importoprelievi").Value = 0
 
-            rrcd4.Fields("eurodepositi").Value = Math.Round(NetTransferred.Text, 2)
+            rrcd4.Fields("eurodepositi").Value = Math.Round(CDbl(NetTransferred.Text), 2)
             rrcd4.Fields("europrelievi").Value = 0
 
             rrcd4.Fields("IdValuta").Value = C_Valuta_1
@@ -343,7 +343,7 @@ Partial Class TransfersALocoCorrezione
                 ' Reporting debit for charges is gross minus the rounded net, so the rows balance.
                 ' Example: gross 500, net 490.196 rounds to 490.20, charges 9.80; the first row
                 ' 490.20 plus 9.80 equals the 500.00 credited on the bank row.
-                rrcd4.Fields("eurodepositi").Value = Math.Round(grossTransferred.Text - Math.Round(NetTransferred.Text, 2), 2)
+                rrcd4.Fields("eurodepositi").Value = Math.Round(grossTransferred.Text - Math.Round(CDbl(NetTransferred.Text), 2), 2)
 
 
                 rrcd4.Fields("idprogettorendiconto").Value = C_ProgettoRendiconto
@@ -427,7 +427,7 @@ Partial Class TransfersALocoCorrezione
                 End If
                 rrcd4.Fields("importoprelievi").Value = 0
 
-                rrcd4.Fields("eurodepositi").Value = Math.Round(NetTransferred.Text, 2)
+                rrcd4.Fields("eurodepositi").Value = Math.Round(CDbl(NetTransferred.Text), 2)
                 rrcd4.Fields("europrelievi").Value = 0
 
                 rrcd4.Fields("IdValuta").Value = C_Valuta_1
@@ -517,7 +517,7 @@ Partial Class TransfersALocoCorrezione
                 If Not IsNt(TransfersChargeValuta.Text) Then
                     rrcd4.Fields("importoprelievi").Value = AmountInCurrency.Text - TransfersChargeValuta.Text + 0
                 End If
-                rrcd4.Fields("europrelievi").Value = Math.Round(NetTransferred.Text, 2)
+                rrcd4.Fields("europrelievi").Value = Math.Round(CDbl(NetTransferred.Text), 2)
 
                 If rrcd4.Fields("importoprelievi").Value < 0 Then
                     rrcd4.Fields("importodepositi").Value = rrcd4.Fields("importoprelievi").Value * -1

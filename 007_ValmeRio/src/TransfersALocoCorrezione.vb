@@ -9,6 +9,7 @@ Partial Friend Class TransfersALocoCorrezione
     Dim C_ContoSpese As Double
     Dim C_Valuta_1 As Double
     Dim C_Contatto As Double
+    Dim C_tasso, C_Transferred, C_received, C_bank As Decimal
 
     Public WithEvents TransfersChargeValuta As TextBox
     Public WithEvents ExchangeRate As TextBox

@@ -48,6 +48,7 @@ Partial Friend Class TransfersHQCompensazioni
     Dim C_SedeC As Double
     Dim C_ContoSpese As Double
     Dim valida As Boolean
+    Dim Condizione As String
     Dim C_contoTransitorio As Double
     ''' <summary>
     ''' Money totals are Decimal while the exchange working values below are Double; in Visual Basic
