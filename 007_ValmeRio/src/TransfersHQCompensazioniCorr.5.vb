@@ -181,4 +181,35 @@ Partial Friend Class TransfersHQCompensazioniCorr
         End If
     End Sub
 
+    Private Sub AmountInCurrency_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles AmountInCurrency.Enter
+        With AmountInCurrency
+            .Select(0, Len(.Text))
+        End With
+    End Sub
+
+    ''' <summary>
+    ''' Enter or Tab formats the amount to 2 decimals and moves on to NetTransferred; a text that is
+    ''' no number is selected whole and keeps the focus.
+    ''' </summary>
+    Private Sub AmountInCurrency_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles AmountInCurrency.KeyPress
+        Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
+        If KeyAscii = 13 Or KeyAscii = 9 Then
+            If IsNumeric(AmountInCurrency.Text) Then
+                Dim testoImporto As String = AmountInCurrency.Text
+                ControllaVirgola(testoImporto)
+                AmountInCurrency.Text = FormatNumber(testoImporto, 2)
+                NetTransferred.Focus()
+            Else
+                With AmountInCurrency
+                    .Select(0, Len(.Text))
+                End With
+                AmountInCurrency.Focus()
+            End If
+        End If
+        eventArgs.KeyChar = Chr(KeyAscii)
+        If KeyAscii = 0 Then
+            eventArgs.Handled = True
+        End If
+    End Sub
+
 End Class
