@@ -10,7 +10,7 @@ Partial Friend Class TransferhqIncassoDonor
 		If DcProgetto.SelectedValue Is Nothing Then Exit Sub
 		
 		C_ProgettoRendiconto = CDbl(DcProgetto.SelectedValue)
-		DcProgetto.Text = DcProgetto.SelectedItem.ToString
+		DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
 		
 		Frame4.Enabled = True
 		' Project ids above this threshold get the date check here and skip the office combo.
@@ -211,7 +211,7 @@ lBL_Where_7_2020:
 		
 		If DCBItem2.SelectedValue Is Nothing Then Exit Sub
 		C_contobanca = CDbl(DCBItem2.SelectedValue)
-		DCBItem2.Text = DCBItem2.SelectedItem.ToString
+		DCBItem2.Text = DCBItem2.GetItemText(DCBItem2.SelectedItem)
 		
 		' The contact combo is required if any of these six account checks says so. Otherwise
 		' focus goes straight to the save button. The same list is repeated in KeyPress and in
@@ -278,7 +278,7 @@ lBL_Where_7_2020:
 		
 		If ComboSede.SelectedValue Is Nothing Then Exit Sub
 		C_SedeCompetenza = CDbl(ComboSede.SelectedValue)
-		ComboSede.Text = ComboSede.SelectedItem.ToString
+		ComboSede.Text = ComboSede.GetItemText(ComboSede.SelectedItem)
 		' The administrative office defaults to the office of competence only while it is still
 		' unset.
 		If IsNt(C_SedeAmm) And Not IsNt(C_SedeCompetenza) Then
@@ -346,7 +346,7 @@ lBL_Where_7_2020:
 		If ComboSedeAmm.SelectedValue Is Nothing Then Exit Sub
 		
 		C_SedeAmm = CDbl(ComboSedeAmm.SelectedValue)
-		ComboSedeAmm.Text = ComboSedeAmm.SelectedItem.ToString
+		ComboSedeAmm.Text = ComboSedeAmm.GetItemText(ComboSedeAmm.SelectedItem)
 		If Not IsNt(C_SedeAmm) Then
 			DataCombo3.Focus()
 		End If
@@ -524,7 +524,7 @@ lBL_Where_7_2020:
 		On Error Resume Next
 
 		C_Contatto = CDbl(DataCombo2.SelectedValue)
-		DataCombo2.Text = DataCombo2.SelectedItem.ToString
+		DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
 		If Not IsNt(C_Contatto) Then
 			N_Badge = F_Badge(C_Contatto)
 			Command1.Enabled = True
@@ -560,7 +560,7 @@ lBL_Where_7_2020:
 		If DataCombo3.SelectedValue Is Nothing Then Exit Sub
 
 		C_Valuta_2 = CDbl(DataCombo3.SelectedValue)
-		DataCombo3.Text = DataCombo3.SelectedItem.ToString
+		DataCombo3.Text = DataCombo3.GetItemText(DataCombo3.SelectedItem)
 
 		grossbirr.Focus()
 

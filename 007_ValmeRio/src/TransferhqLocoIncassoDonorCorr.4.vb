@@ -11,7 +11,7 @@ Partial Friend Class TransferhqLocoIncassoDonorCorr
         ' The id arrives as a string and is stored in a Double through implicit conversion under
         ' Option Strict Off. A non-numeric value would throw here.
         C_ProgettoRendiconto = DcProgetto.SelectedValue.ToString
-        DcProgetto.Text = DcProgetto.SelectedItem.ToString
+        DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
         Frame4.Enabled = True
         Frame5.Enabled = True
         ' Projects with an id above 10000001.0 take their office from the project, and ComboSede
@@ -203,7 +203,7 @@ Partial Friend Class TransferhqLocoIncassoDonorCorr
     Private Sub DCBanca1_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DCBanca1.SelectionChangeCommitted
         If DCBanca1.SelectedValue Is Nothing Then Exit Sub
         C_contobanca = DCBanca1.SelectedValue
-        DCBanca1.Text = DCBanca1.SelectedItem.ToString
+        DCBanca1.Text = DCBanca1.GetItemText(DCBanca1.SelectedItem)
         Command1.Enabled = True
         ' With Or, a missing contact alone sends focus to the contact box. The account tests
         ' decide only once a contact is set. Command1 is already enabled at this point in every
@@ -263,7 +263,7 @@ Partial Friend Class TransferhqLocoIncassoDonorCorr
             Exit Sub
         End If
         C_SedeCompetenza = ComboSede.SelectedValue.ToString
-        ComboSede.Text = ComboSede.SelectedItem.ToString
+        ComboSede.Text = ComboSede.GetItemText(ComboSede.SelectedItem)
         ' The administrative office copies the competence office only while it is unset. Later
         ' changes of the competence office do not overwrite it.
         If IsNt(C_SedeAmm) Then
@@ -319,7 +319,7 @@ Partial Friend Class TransferhqLocoIncassoDonorCorr
     Private Sub ComboSedeAmm_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboSedeAmm.SelectionChangeCommitted
         If ComboSedeAmm.SelectedValue Is Nothing Then Exit Sub
         C_SedeAmm = ComboSedeAmm.SelectedValue
-        ComboSedeAmm.Text = ComboSedeAmm.SelectedItem.ToString
+        ComboSedeAmm.Text = ComboSedeAmm.GetItemText(ComboSedeAmm.SelectedItem)
         DataCombo3.Enabled = True
         DataCombo3.Focus()
 
@@ -459,7 +459,7 @@ Partial Friend Class TransferhqLocoIncassoDonorCorr
         On Error Resume Next
         C_Contatto = CDbl(DataCombo2.SelectedValue.ToString)
 
-        DataCombo2.Text = DataCombo2.SelectedItem.ToString
+        DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
         If IsNt(C_Contatto) Then
             C_Contatto = 0
         End If

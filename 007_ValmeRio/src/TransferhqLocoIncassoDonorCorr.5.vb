@@ -14,7 +14,7 @@ Partial Friend Class TransferhqLocoIncassoDonorCorr
 	Private Sub DataCombo3_SelectionChangeCommitted(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DataCombo3.SelectionChangeCommitted
 		If DataCombo3.SelectedValue Is Nothing Then Exit Sub
 		C_Valuta_2 = DataCombo3.SelectedValue
-		DataCombo3.Text = DataCombo3.SelectedItem.ToString()
+		DataCombo3.Text = DataCombo3.GetItemText(DataCombo3.SelectedItem)
 
 		' With currency 1001 there is no gross amount to enter, so focus skips straight to the net
 		' amount.

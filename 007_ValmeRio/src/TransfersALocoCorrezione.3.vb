@@ -63,7 +63,7 @@ Partial Class TransfersALocoCorrezione
 		If DcProgetto.SelectedValue Is Nothing Then
 		Else
 			C_ProgettoRendiconto = DcProgetto.SelectedValue
-			DcProgetto.Text = DcProgetto.SelectedItem.ToString
+			DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
 			If IsNt(C_ProgettoRendiconto) Then
 				Exit Sub
 			End If
@@ -244,7 +244,7 @@ Partial Class TransfersALocoCorrezione
 			'no selection 
 		Else
 			C_contobanca = DCBanca1.SelectedValue
-			DCBanca1.Text = DCBanca1.SelectedItem.ToString
+			DCBanca1.Text = DCBanca1.GetItemText(DCBanca1.SelectedItem)
 			C_idgruppo2 = Conto_Collegato(C_contobanca)
 			' With no transfer charges, the expense account is skipped and focus goes straight to
 			' Command1.
@@ -303,7 +303,7 @@ Partial Class TransfersALocoCorrezione
 		Else
 			C_ContoSpese = DcSpese.SelectedValue
 
-			DcSpese.Text = DcSpese.SelectedItem.ToString
+			DcSpese.Text = DcSpese.GetItemText(DcSpese.SelectedItem)
 			C_idgruppo1 = Conto_Collegato(C_ContoSpese)
 
 			If IsNt(C_ContoSpese) = False Then
@@ -424,7 +424,7 @@ Partial Class TransfersALocoCorrezione
 		Else
 			C_SedeCompetenza = ComboSede.SelectedValue
 
-			ComboSede.Text = ComboSede.SelectedItem.ToString
+			ComboSede.Text = ComboSede.GetItemText(ComboSede.SelectedItem)
 			' The administrative office copies the competent office only while it is still unset,
 			' so a choice made earlier is kept.
 			If IsNt(C_SedeAmm) And IsNt(C_SedeCompetenza) = False Then
@@ -482,7 +482,7 @@ Partial Class TransfersALocoCorrezione
 		Else
 			C_SedeAmm = ComboSedeAmm.SelectedValue
 
-			ComboSedeAmm.Text = ComboSedeAmm.SelectedItem.ToString
+			ComboSedeAmm.Text = ComboSedeAmm.GetItemText(ComboSedeAmm.SelectedItem)
 			If IsNt(C_SedeAmm) = False Then
 				Descrizione.Focus()
 			End If

@@ -178,7 +178,7 @@ L0:
         End If
         ' Under Option Strict Off the selected value is converted to Double implicitly.
         C_Valuta_1 = DataCombo2.SelectedValue
-        DataCombo2.Text = DataCombo2.SelectedItem.ToString
+        DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
         If C_Valuta_1 = 1001 Then
             C_ContoTransfers = F_ContoInvii
             Combo4.Text = CaricaValore("Conti", "nomeconto", "idconto", C_ContoTransfers)

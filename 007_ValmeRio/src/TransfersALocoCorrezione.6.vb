@@ -236,7 +236,7 @@ Partial Friend Class TransfersALocoCorrezione
 	Private Sub DataCombo4_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataCombo4.SelectionChangeCommitted
 		If DataCombo4.SelectedValue Is Nothing Then Exit Sub
 		C_Contatto = CType(DataCombo4.SelectedValue, Double)
-		DataCombo4.Text = DataCombo4.SelectedItem.ToString
+		DataCombo4.Text = DataCombo4.GetItemText(DataCombo4.SelectedItem)
 		N_Badge = ""
 		' The badge is cleared first and set only when the expense account uses badges.
 		If F_UsaBadge(C_ContoSpese) Then N_Badge = F_Badge(C_Contatto)

@@ -27,6 +27,10 @@ Partial Friend Class TransfersALocoCorrezione
     Public WithEvents ComboSede As ComboBox
     Public WithEvents DcProgetto As ComboBox
 
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
 
     Private Sub Carica_CoFinanziatore()
         ' Co-financing partners depend on the chosen expense account, so with none chosen the list

@@ -393,7 +393,7 @@ Partial Friend Class TransfersHQCambiaValutaIE
         ' The selected key is stored as a Double and later saved as IDContoBanca.
         C_ContoBanca_C = DcBanca2.SelectedValue
 
-        DcBanca2.Text = DcBanca2.SelectedItem.ToString
+        DcBanca2.Text = DcBanca2.GetItemText(DcBanca2.SelectedItem)
 
         ' The linked group of the bank account is saved as idgruppo2.
         C_idgruppo2_C = Conto_Collegato(C_ContoBanca_C)
@@ -432,7 +432,7 @@ Partial Friend Class TransfersHQCambiaValutaIE
         C_ContoSpese_C = DcSpese.SelectedValue
 
 
-        DcSpese.Text = DcSpese.SelectedItem.ToString
+        DcSpese.Text = DcSpese.GetItemText(DcSpese.SelectedItem)
 
         ' The linked group of the charges account is saved as idgruppo1.
         C_idgruppo1_C = Conto_Collegato(C_ContoSpese_C)
@@ -477,7 +477,7 @@ Partial Friend Class TransfersHQCambiaValutaIE
 
         C_ContoDiffC = DcDCambio.SelectedValue
 
-        DcDCambio.Text = DcDCambio.SelectedItem.ToString
+        DcDCambio.Text = DcDCambio.GetItemText(DcDCambio.SelectedItem)
 
         ' Either condition enables saving, so Command1 can be reached without a difference
         ' account.

@@ -133,7 +133,7 @@ Partial Friend Class TransfersHQCambiaValutaIE
 			If .SelectedValue Is Nothing Then
             Else
                 C_SedeCompetenza_C = .SelectedValue
-				ComboSede1.Text = ComboSede1.SelectedItem.ToString
+				ComboSede1.Text = ComboSede1.GetItemText(ComboSede1.SelectedItem)
 
                 If IsNothing.IsNt(C_SedeAmm1) And IsNothing.IsNt(C_SedeCompetenza_C) = False Then
 
@@ -195,7 +195,7 @@ Partial Friend Class TransfersHQCambiaValutaIE
 		With DcProgetto1
             If .SelectedValue Is Nothing Then Exit Sub
             C_progetto_Crendiconto_C = .SelectedValue
-            .Text = .SelectedItem.ToString
+            .Text = .GetItemText(.SelectedItem)
 
             ' Projects above 10000001 already carry an office, so focus skips the office combo.
             ' For other projects the user picks the office in ComboSede1.

@@ -40,7 +40,7 @@ Partial Friend Class TransfersHQCambiaValutaIE
 
         C_ValutaC = CDbl(DataCombo2.SelectedValue)
 
-        DataCombo2.Text = DataCombo2.SelectedItem.ToString
+        DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
 
         grossbirr.Focus()
         Exit Sub

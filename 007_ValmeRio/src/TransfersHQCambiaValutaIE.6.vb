@@ -136,7 +136,7 @@ Partial Friend Class TransfersHQCambiaValutaIE
         'prende in carico amm di rendiconto
         If DcProgetto.SelectedValue Is Nothing Then Exit Sub
         C_ProgettoRendiconto = DcProgetto.SelectedValue
-        DcProgetto.Text = DcProgetto.SelectedItem.ToString
+        DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
         ' C_progetto_Crendiconto_C takes only the first project chosen while IsNt holds for it;
         ' later choices do not overwrite it.
         If IsNt(C_progetto_Crendiconto_C) Then C_progetto_Crendiconto_C = C_ProgettoRendiconto
@@ -285,7 +285,7 @@ Partial Friend Class TransfersHQCambiaValutaIE
 
         If DCBanca1.SelectedValue Is Nothing Then Exit Sub
         C_contobanca = DCBanca1.SelectedValue
-        DCBanca1.Text = DCBanca1.SelectedItem.ToString
+        DCBanca1.Text = DCBanca1.GetItemText(DCBanca1.SelectedItem)
         ' C_idgruppo2 is the group linked to the chosen bank account.
         C_idgruppo2 = Conto_Collegato(C_contobanca)
         Descrizione.Focus()
@@ -319,7 +319,7 @@ Partial Friend Class TransfersHQCambiaValutaIE
     Private Sub ComboSede_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboSede.SelectionChangeCommitted
         If ComboSede.SelectedValue Is Nothing Then Exit Sub
         C_SedeC = ComboSede.SelectedValue
-        ComboSede.Text = ComboSede.SelectedItem.ToString
+        ComboSede.Text = ComboSede.GetItemText(ComboSede.SelectedItem)
         ' The administrative office follows a manual office choice only while IsNt holds for it.
         If IsNt(C_SedeAmm) And Not IsNt(C_SedeC) Then C_SedeAmm = C_SedeC : ComboSedeAmm.Text = CaricaValore("elencosedi", "città", "idsede", C_SedeAmm)
         If Not IsNt(C_SedeC) Then

@@ -49,7 +49,7 @@ Partial Friend Class TransfersHQCambiaValutaIE
         ' With no item selected, the previous id is kept.
         If ComboSedeAmm.SelectedValue Is Nothing Then Exit Sub
         C_SedeAmm = ComboSedeAmm.SelectedValue
-        ComboSedeAmm.Text = ComboSedeAmm.SelectedItem.ToString
+        ComboSedeAmm.Text = ComboSedeAmm.GetItemText(ComboSedeAmm.SelectedItem)
         Visualizza()
         DataCombo1.Focus()
     End Sub
@@ -74,7 +74,7 @@ Partial Friend Class TransfersHQCambiaValutaIE
     Private Sub ComboSedeAmm1_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboSedeAmm1.SelectionChangeCommitted
         If ComboSedeAmm1.SelectedValue Is Nothing Then Exit Sub
         C_SedeAmm1 = ComboSedeAmm1.SelectedValue
-        ComboSedeAmm1.Text = ComboSedeAmm1.SelectedItem.ToString
+        ComboSedeAmm1.Text = ComboSedeAmm1.GetItemText(ComboSedeAmm1.SelectedItem)
         DataCombo2.Focus()
     End Sub
     Private Sub ComboSedeAmm1_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ComboSedeAmm1.Enter
@@ -353,7 +353,7 @@ ERR1:
     Private Sub DataCombo1_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles DataCombo1.SelectionChangeCommitted
         If DataCombo1.SelectedValue Is Nothing Then Exit Sub
         C_ValutaSC = DataCombo1.SelectedValue
-        DataCombo1.Text = DataCombo1.SelectedItem.ToString
+        DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem)
         If IsNothing.IsNt(C_ValutaSC) = False Then
             C_ValutaC = C_ValutaSC
             If IsNothing.IsNt(C_ValutaC) = False Then

@@ -288,7 +288,7 @@ EventExitSub:
 			Exit Sub
 		End If
 		C_ContoBanca_C = DcBanca2.SelectedValue 'ContoScelto
-		DcBanca2.Text = DcBanca2.SelectedItem.ToString
+		DcBanca2.Text = DcBanca2.GetItemText(DcBanca2.SelectedItem)
 		' The linked group of the chosen bank account is stored in idgruppo2 for saving.
 		C_idgruppo2_C = Conto_Collegato(C_ContoBanca_C)
 		DcSpese.Focus()
@@ -315,7 +315,7 @@ EventExitSub:
 			Exit Sub
 		End If
 		C_ContoSpese_C = DcSpese.SelectedValue 'ContoScelto
-		DcSpese.Text = DcSpese.SelectedItem.ToString
+		DcSpese.Text = DcSpese.GetItemText(DcSpese.SelectedItem)
 		' The linked group of the chosen expense account is stored in idgruppo1 for saving.
 		C_idgruppo1_C = Conto_Collegato(C_ContoSpese_C)
 		' Focus moves on once an account is set, or straight away when there are no bank charges.
@@ -346,7 +346,7 @@ EventExitSub:
 		End If
 		
 		C_ContoDiffC = DcDCambio.SelectedValue 'ContoScelto
-		DcDCambio.Text = DcDCambio.SelectedItem.ToString
+		DcDCambio.Text = DcDCambio.GetItemText(DcDCambio.SelectedItem)
 		' Saving is enabled once an exchange-difference account is chosen, or when there is no
 		' difference to book.
 		If IsNothing.IsNt(C_ContoDiffC) = False Or IsNothing.IsNt(DiffCambioCambiati.Text) Then

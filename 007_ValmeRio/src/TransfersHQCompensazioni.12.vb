@@ -100,7 +100,7 @@ Lbl_ErrorHandler:
             Exit Sub
         End If
         C_SedeCompetenza_C = ComboSede1.SelectedValue
-        ComboSede1.Text = ComboSede1.SelectedItem.ToString
+        ComboSede1.Text = ComboSede1.GetItemText(ComboSede1.SelectedItem)
 
         ' Copy to the admin office first, so that focus moves on with both offices filled.
         If IsNothing.IsNt(C_SedeAmm1) And Not IsNothing.IsNt(C_SedeCompetenza_C) Then
@@ -145,7 +145,7 @@ Lbl_ErrorHandler:
         End If
 
         C_progetto_Crendiconto_C = DcProgetto1.SelectedValue
-        DcProgetto1.Text = DcProgetto1.SelectedItem.ToString
+        DcProgetto1.Text = DcProgetto1.GetItemText(DcProgetto1.SelectedItem)
 
         ' Above 10000001 the office comes from the project, so the office field is skipped.
         ' Accounts are reloaded on both paths.

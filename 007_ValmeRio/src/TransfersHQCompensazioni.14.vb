@@ -40,7 +40,7 @@ Partial Friend Class TransfersHQCompensazioni
         On Error Resume Next
         ' C_ValutaC is later written as IdValuta and used to look up the description in valute.
         C_ValutaC = DataCombo2.SelectedValue
-        DataCombo2.Text = DataCombo2.SelectedItem.ToString
+        DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
         Grossbirr.Focus()
     End Sub
 

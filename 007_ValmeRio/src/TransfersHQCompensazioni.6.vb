@@ -154,7 +154,7 @@ Partial Friend Class TransfersHQCompensazioni
             Return
         End If
         C_ProgettoRendiconto = DcProgetto.SelectedValue
-        DcProgetto.Text = DcProgetto.SelectedItem.ToString()
+        DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
 
         ' Filled only when IsNothing.IsNt holds for it, so the first project chosen is kept there.
         If IsNothing.IsNt(C_progetto_Crendiconto_C) Then
@@ -360,7 +360,7 @@ Partial Friend Class TransfersHQCompensazioni
     Private Sub DCBanca1_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles DCBanca1.SelectionChangeCommitted
         If (DCBanca1.SelectedValue Is Nothing) Then Return
         C_contobanca = DCBanca1.SelectedValue
-        DCBanca1.Text = DCBanca1.SelectedItem.ToString()
+        DCBanca1.Text = DCBanca1.GetItemText(DCBanca1.SelectedItem)
 
         ' The bank account's linked group is taken as soon as the bank is picked.
         C_idgruppo2 = Conto_Collegato(C_contobanca)
@@ -404,7 +404,7 @@ Partial Friend Class TransfersHQCompensazioni
     Private Sub ComboSede_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles ComboSede.SelectionChangeCommitted
         If ComboSede.SelectedValue Is Nothing Then Return
         C_SedeC = ComboSede.SelectedValue
-        ComboSede.Text = ComboSede.SelectedItem.ToString()
+        ComboSede.Text = ComboSede.GetItemText(ComboSede.SelectedItem)
         ' The operating office is copied over only when no administrative office is set yet.
         If IsNothing.IsNt(C_SedeAmm) = True And Not IsNothing.IsNt(C_SedeC) = True Then
             C_SedeAmm = C_SedeC
@@ -448,7 +448,7 @@ Partial Friend Class TransfersHQCompensazioni
     Private Sub ComboSedeAmm_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles ComboSedeAmm.SelectionChangeCommitted
         If ComboSedeAmm.SelectedValue Is Nothing Then Return
         C_SedeAmm = ComboSedeAmm.SelectedValue
-        ComboSedeAmm.Text = ComboSedeAmm.SelectedItem.ToString()
+        ComboSedeAmm.Text = ComboSedeAmm.GetItemText(ComboSedeAmm.SelectedItem)
         Visualizza()
         DataCombo1.Focus()
     End Sub

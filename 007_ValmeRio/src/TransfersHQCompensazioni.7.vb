@@ -47,7 +47,7 @@ Partial Friend Class TransfersHQCompensazioni
 
         C_SedeAmm1 = ComboSedeAmm1.SelectedValue
 
-        ComboSedeAmm1.Text = ComboSedeAmm1.SelectedItem.ToString
+        ComboSedeAmm1.Text = ComboSedeAmm1.GetItemText(ComboSedeAmm1.SelectedItem)
 
         DataCombo2.Focus()
 
@@ -365,7 +365,7 @@ vaiaazzera:
     Private Sub DataCombo1_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataCombo1.SelectionChangeCommitted
         If DataCombo1.SelectedValue Is Nothing Then Exit Sub
         C_ValutaSC = DataCombo1.SelectedValue
-        DataCombo1.Text = DataCombo1.SelectedItem.ToString
+        DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem)
 
         ' Picking the first currency also overwrites the second currency with the same id and
         ' shows it in DataCombo2.

@@ -4,7 +4,7 @@ Partial Friend Class TransfersHQCompensazioniCorr
     Private Sub DataCombo2_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataCombo2.SelectionChangeCommitted
         If DataCombo2.SelectedValue Is Nothing Then Exit Sub
         C_ValutaC = DataCombo2.SelectedValue
-        DataCombo2.Text = DataCombo2.SelectedItem.ToString
+        DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
         ' For currency 1001 the converted amount is the net transferred amount itself.
         If C_ValutaC = 1001 Then
             CambiatiInforEuro.Text = NetTransferred.Text

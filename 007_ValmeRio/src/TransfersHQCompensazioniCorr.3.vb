@@ -133,7 +133,7 @@ Partial Friend Class TransfersHQCompensazioniCorr
         If DCBanca1.SelectedValue Is Nothing Then Exit Sub
         ' SelectedValue is converted to Double, like every other id on this form.
         C_contobanca = Me.DCBanca1.SelectedValue
-        DCBanca1.Text = DCBanca1.SelectedItem.ToString
+        DCBanca1.Text = DCBanca1.GetItemText(DCBanca1.SelectedItem)
         C_idgruppo2 = Conto_Collegato(C_contobanca) 'ho già fatto il controllo che sei autorizzato a vedere quel gruppo e sottoconto.
         Descrizione.Focus()
     End Sub
@@ -185,7 +185,7 @@ Partial Friend Class TransfersHQCompensazioniCorr
     Private Sub ComboSede_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboSede.SelectionChangeCommitted
         If ComboSede.SelectedValue Is Nothing Then Exit Sub
         C_SedeC = ComboSede.SelectedValue
-        ComboSede.Text = ComboSede.SelectedItem.ToString
+        ComboSede.Text = ComboSede.GetItemText(ComboSede.SelectedItem)
         ' Same rule here: once C_SedeAmm is set, changing the office no longer changes it.
         If IsNothing.IsNt(C_SedeAmm) And Not IsNothing.IsNt(C_SedeC) Then
             C_SedeAmm = C_SedeC
@@ -239,7 +239,7 @@ Partial Friend Class TransfersHQCompensazioniCorr
     Private Sub ComboSedeAmm_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboSedeAmm.SelectionChangeCommitted
         If ComboSedeAmm.SelectedValue Is Nothing Then Exit Sub
         C_SedeAmm = ComboSedeAmm.SelectedValue
-        ComboSedeAmm.Text = ComboSedeAmm.SelectedItem.ToString
+        ComboSedeAmm.Text = ComboSedeAmm.GetItemText(ComboSedeAmm.SelectedItem)
         Visualizza()
         DataCombo1.Focus()
     End Sub
@@ -278,7 +278,7 @@ Partial Friend Class TransfersHQCompensazioniCorr
     Private Sub ComboSedeAmm1_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboSedeAmm1.SelectionChangeCommitted
         If ComboSedeAmm1.SelectedValue Is Nothing Then Exit Sub
         C_SedeAmm1 = ComboSedeAmm1.SelectedValue
-        ComboSedeAmm1.Text = ComboSedeAmm1.SelectedItem.ToString
+        ComboSedeAmm1.Text = ComboSedeAmm1.GetItemText(ComboSedeAmm1.SelectedItem)
         DataCombo2.Focus()
     End Sub
     Private Sub ComboSedeAmm1_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ComboSedeAmm1.Enter

@@ -360,7 +360,7 @@ Partial Friend Class TransfersHQCompensazioniCorr
 
 
         C_ContoBanca_C = DcBanca2.SelectedValue
-        DcBanca2.Text = DcBanca2.SelectedItem.ToString
+        DcBanca2.Text = DcBanca2.GetItemText(DcBanca2.SelectedItem)
         ' The bank's linked account fills C_idgruppo2_C, which is saved as idgruppo2.
         C_idgruppo2_C = Conto_Collegato(C_ContoBanca_C)
         DcSpese.Focus()
@@ -387,7 +387,7 @@ Partial Friend Class TransfersHQCompensazioniCorr
             Exit Sub
         End If
         C_ContoSpese_C = DcSpese.SelectedValue
-        DcSpese.Text = DcSpese.SelectedItem.ToString
+        DcSpese.Text = DcSpese.GetItemText(DcSpese.SelectedItem)
         C_idgruppo1_C = Conto_Collegato(C_ContoSpese_C)
 
 
@@ -422,7 +422,7 @@ Partial Friend Class TransfersHQCompensazioniCorr
         End If
 
         C_ContoDiffC = DcDCambio.SelectedValue
-        DcDCambio.Text = DcDCambio.SelectedItem.ToString
+        DcDCambio.Text = DcDCambio.GetItemText(DcDCambio.SelectedItem)
 
         ' Command1 is enabled once an exchange-difference account is set, or when there is no
         ' difference to post.

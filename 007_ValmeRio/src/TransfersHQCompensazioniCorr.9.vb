@@ -137,7 +137,7 @@ Partial Friend Class TransfersHQCompensazioniCorr
         If ComboSede1.SelectedValue Is Nothing Then Exit Sub
 
         C_SedeCompetenza_C = CDbl(ComboSede1.SelectedValue)
-        ComboSede1.Text = ComboSede1.SelectedItem.ToString
+        ComboSede1.Text = ComboSede1.GetItemText(ComboSede1.SelectedItem)
 
         If IsNt(C_SedeAmm1) And Not IsNt(C_SedeCompetenza_C) Then
             C_SedeAmm1 = C_SedeCompetenza_C
@@ -186,7 +186,7 @@ Partial Friend Class TransfersHQCompensazioniCorr
         If DcProgetto1.SelectedValue Is Nothing Then Exit Sub
 
         C_progetto_Crendiconto_C = CDbl(DcProgetto1.SelectedValue)
-        DcProgetto1.Text = DcProgetto1.SelectedItem.ToString
+        DcProgetto1.Text = DcProgetto1.GetItemText(DcProgetto1.SelectedItem)
 
         ' Above the threshold the site comes from the project, so the site box is skipped. The
         ' early exit means the currency text below is only restored for lower ids.
