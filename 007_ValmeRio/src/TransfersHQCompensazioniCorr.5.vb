@@ -188,8 +188,9 @@ Partial Friend Class TransfersHQCompensazioniCorr
     End Sub
 
     ''' <summary>
-    ''' Enter or Tab formats the amount to 2 decimals and moves on to NetTransferred; a text that is
-    ''' no number is selected whole and keeps the focus.
+    ''' Enter or Tab formats the amount to 2 decimals, keeps it as the amount changed that the save
+    ''' posts (in euro it is also the net amount) and moves on to NetTransferred; a text that is no
+    ''' number is selected whole and keeps the focus.
     ''' </summary>
     Private Sub AmountInCurrency_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles AmountInCurrency.KeyPress
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
@@ -198,6 +199,8 @@ Partial Friend Class TransfersHQCompensazioniCorr
                 Dim testoImporto As String = AmountInCurrency.Text
                 ControllaVirgola(testoImporto)
                 AmountInCurrency.Text = FormatNumber(testoImporto, 2)
+                Importo_cambiato = AmountInCurrency.Text + 0
+                If C_ValutaSC = 1001 Then NetTransferred.Text = AmountInCurrency.Text
                 NetTransferred.Focus()
             Else
                 With AmountInCurrency
