@@ -50,6 +50,10 @@ Public Class TrasferimentiTraSediTests
         Return messaggi.Where(Function(m) m.StartsWith(avviso)).Select(Function(m) CInt(m.Substring(avviso.Length))).ToList()
     End Function
 
+    Private Function Righe() As Integer
+        Return CInt(Azienda.Sql(Ditta.Db, "select count(*) from partitadoppia").Rows(0)(0))
+    End Function
+
     Private Function Registra(maschera As String, ParamArray campi() As String) As List(Of Integer)
         Dim f = Apri(maschera)
         Compila(f, campi)
@@ -72,6 +76,12 @@ Public Class TrasferimentiTraSediTests
         Return {"Iddate=" & data, "DcProgetto=10000001", "DcProgetto!", "DcProgetto1=10000002", "DcProgetto1!", "DCBanca1=100", "DcBanca2=110", "DataCombo1=1001", "DataCombo2=1001", "Descrizione=Compensazione", "AmountInCurrency=50", "AmountInCurrency^", "NetTransferred=50", "Grossbirr=50", "received=50", "Bankcharges=0", "CambiatiInforEuro=50", "DiffCambioCambiati=0", "ExchangeRate=1", "ExchangeRate_C=1"}
     End Function
 
+    ''' <summary>Nairobi's project gives 150 euro back to the NGO, from Nairobi's bank to Roma's.</summary>
+    Private Shared Function Restituzione(data As String) As String()
+        Return {"Iddate=" & data, "AmountInCurrency=150", "NetTransferred=150", "grossbirr=150", "received=150", "Bankcharges=0", "CambiatiInforEuro=150", "DiffCambioCambiati=0",
+                "DcProgetto=10000002", "DcProgetto!", "DCBanca1=110", "DcBanca2=100", "DataCombo1=1001", "DataCombo2=1001", "AmountInCurrency^", "Description=Restituzione", "ExchangeRate=1", "ExchangeRate_C=1"}
+    End Function
+
     <Fact>
     Public Sub UnIncassoDaDonatoreInSedeVaInBancaEIntroiti()
         Dim n = Registra("TransferhqIncassoDonor", "Iddate=19/03/2024", "DcProgetto=10000002", "DCBItem2=120", "DataCombo3=1001", "NetTransferred=500", "grossbirr=500", "Description=Donazione")
@@ -90,8 +100,7 @@ Public Class TrasferimentiTraSediTests
 
     <Fact>
     Public Sub UnaRestituzioneDelProgettoAllOngMuoveLeDueBanche()
-        Dim n = Registra("TransfersProjToOng", "Iddate=23/03/2024", "AmountInCurrency=150", "NetTransferred=150", "grossbirr=150", "received=150", "Bankcharges=0", "CambiatiInforEuro=150", "DiffCambioCambiati=0",
-                         "DcProgetto=10000002", "DcProgetto!", "DCBanca1=110", "DcBanca2=100", "DataCombo1=1001", "DataCombo2=1001", "AmountInCurrency^", "Description=Restituzione", "ExchangeRate=1", "ExchangeRate_C=1")
+        Dim n = Registra("TransfersProjToOng", Restituzione("23/03/2024"))
         Assert.Equal(2, n.Count)
         ' Nairobi's bank pays against the project's debt to the NGO; Roma's bank takes it against the NGO's credit.
         Assert.Equal("110:0-150 200:150-0 210:0-150 270:150-0", Movimenti(n(0)))
@@ -100,7 +109,6 @@ Public Class TrasferimentiTraSediTests
 
     <Fact>
     Public Sub UnaCompensazioneTraSediPassaPerIlContoDiCompensazione()
-        Dim prima = Ultima()
         Dim n = Registra("TransfersHQCompensazioni", Compensazione("24/03/2024"))
         Assert.Equal(2, n.Count)
         Assert.Equal("100:0-50 200:50-0", Movimenti(n(0)))
@@ -115,19 +123,17 @@ Public Class TrasferimentiTraSediTests
         Azienda.Campo("VariabiliComuni", "Id_sede") = 0
         Dim f = Apri("Transferhq_IE")
         Compila(f, "Iddate=21/03/2024", "IdDataBilancio=21/03/2024", "DcProgetto=10000002", "ComboSede?", "DCBanca1=110", "DataCombo3=1001", "Description=Rientro", "NetTransferred=300", "grossbirr=300", "received=300", "CambiatiInforEuro=300", "ExchangeRate=1")
-        Dim m = Clic(f, "Command1")
-        Dim n = Numeri(m)
-        Assert.True(n.Count = 1, String.Join("|", m))
-        Assert.Equal("110:300-0 200:0-300", Movimenti(n(0)))
+        Dim n = Numeri(Clic(f, "Command1"))
+        Assert.Equal("110:300-0 200:0-300", Movimenti(Assert.Single(n)))
     End Sub
 
     <Fact>
     Public Sub UnInvioAlCampoEsceDallaBancaDelCampo()
-        Dim prima = Ultima()
+        Dim prima = Righe()
         Dim f = Apri("TransfersALocoCorrezione")
         Dim messaggi = Compila(f, "Iddate=22/03/2024", "DcProgetto=10000002", "DCBanca1=110", "DataCombo2=1001", "Descrizione=Al campo", "AmountInCurrency=200", "NetTransferred=200", "grossTransferred=200", "ExchangeRate=1")
         messaggi.AddRange(Clic(f, "Command1"))
-        Assert.Equal(prima + 1, Ultima())
+        Assert.Equal(prima + 2, Righe())
         Assert.Contains(CStr(Ultima()), messaggi)
         Assert.Equal("110:0-200 210:200-0", Movimenti(Ultima()))
     End Sub
@@ -144,5 +150,50 @@ Public Class TrasferimentiTraSediTests
         Clic(f, "Command1")
         Assert.Equal("100:0-40 200:40-0", Movimenti(n(0)))
         Assert.Equal("110:40-0 200:0-40", Movimenti(n(1)))
+    End Sub
+
+    <Fact>
+    Public Sub UnCambioDiValutaSiCorreggeDallaSuaMaschera()
+        Dim n = Registra("TransfersHQCambiaValutaIE", Cambio)
+        Dim f = Correggi(n(0), "TransfersHQCambiaValutaIECorr")
+        Compila(f, "AmountInCurrency=80", "AmountInCurrency^", "NetTransferred=80", "CambiatiInforEuro=80", "grossbirr=10400", "received=10400", "grossbirr!", "DcSpese?")
+        Clic(f, "Command1")
+        Assert.Equal("100:0-80 200:80-0", Movimenti(n(0)))
+        Assert.Equal("110:80-0 200:0-80", Movimenti(n(1)))
+    End Sub
+
+    <Fact>
+    Public Sub UnaRestituzioneAllOngSiCorreggeDallaSuaMaschera()
+        Dim n = Registra("TransfersProjToOng", Restituzione("26/03/2024"))
+        Dim f = Correggi(n(0), "TransfersProjToOngCor")
+        Compila(f, "AmountInCurrency=120", "AmountInCurrency^", "NetTransferred=120", "CambiatiInforEuro=120", "grossbirr=120", "received=120", "grossbirr!", "DcSpese?")
+        Clic(f, "Command1")
+        Assert.Equal("110:0-120 200:120-0 210:0-120 270:120-0", Movimenti(n(0)))
+        Assert.Equal("100:120-0 200:0-120 210:120-0 260:0-120", Movimenti(n(1)))
+    End Sub
+
+    <Fact>
+    Public Sub UnaCompensazioneNelPeriodoChiusoNonSiRegistra()
+        Dim prima = Righe()
+        Dim f = Apri("TransfersHQCompensazioni")
+        Compila(f, Compensazione("15/06/2023"))
+        Dim messaggi = Clic(f, "Command1")
+        Assert.Contains(CStr(Azienda.Chiama("ModuleTraduzioni", "S_WrongDate")), messaggi)
+        Assert.Equal(prima, Righe())
+    End Sub
+
+    <Fact>
+    Public Sub SenzaIlContoDeiCreditiOngLaRestituzioneNonSiRegistra()
+        Dim prima = Righe()
+        Azienda.Sql(Ditta.Db, "update TabellaContiUtiliTransfersHq set IDConto = null where id = 5")
+        Try
+            Dim f = Apri("TransfersProjToOng")
+            Compila(f, "Iddate=28/03/2024", "AmountInCurrency=150", "NetTransferred=150", "DcProgetto=10000002", "DCBanca1=110", "DcBanca2=100", "Description=Restituzione")
+            Dim messaggi = Clic(f, "Command1")
+            Assert.Contains(CStr(Azienda.Chiama("ModuleTraduzioni", "S_WarnAccNgosCredits")), messaggi)
+            Assert.Equal(prima, Righe())
+        Finally
+            Azienda.Sql(Ditta.Db, "update TabellaContiUtiliTransfersHq set IDConto = 260 where id = 5")
+        End Try
     End Sub
 End Class
