@@ -196,4 +196,23 @@ Public Class TrasferimentiTraSediTests
             Azienda.Sql(Ditta.Db, "update TabellaContiUtiliTransfersHq set IDConto = 260 where id = 5")
         End Try
     End Sub
+    <Fact>
+    Public Sub UnIncassoDaDonatoreAlCampoSiCorreggeDallaSuaMaschera()
+        Dim n = Registra("TransferhqLocoIncassoDonor", "Iddate=29/03/2024", "DcProgetto=10000002", "DCBanca1=110", "DataCombo3=1001", "NetTransferred=500", "grossbirr=500", "ExchangeRate=1", "Description=Donazione")
+        Dim f = Correggi(n(0), "TransferhqLocoIncassoDonorCorr")
+        ' Confirming the project opens the amounts; choosing the bank enables the save.
+        Compila(f, "DcProgetto^", "DCBanca1=110", "NetTransferred=450", "Grossbirr=450")
+        Clic(f, "Command1")
+        Assert.Equal("110:450-0 250:0-450", Movimenti(n(0)))
+        Assert.Equal("200:0-450 210:450-0", Movimenti(n(1)))
+    End Sub
+
+    <Fact>
+    Public Sub UnIncassoDaDonatoreInSedeSiCorreggeDallaSuaMaschera()
+        Dim n = Registra("TransferhqIncassoDonor", "Iddate=27/03/2024", "DcProgetto=10000002", "DCBItem2=120", "DataCombo3=1001", "NetTransferred=500", "grossbirr=500", "Description=Donazione")
+        Dim f = Correggi(n(0), "TransferhqIncassoDonorCor")
+        Compila(f, "DcProgetto=10000002", "DCBanca1=120", "DataCombo3=1001", "NetTransferred=400", "Grossbirr=400")
+        Clic(f, "Command1")
+        Assert.Equal("120:400-0 250:0-400", Movimenti(n(0)))
+    End Sub
 End Class
