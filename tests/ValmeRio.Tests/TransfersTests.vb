@@ -118,13 +118,17 @@ Public Class TrasferimentiTraSediTests
         Assert.Equal("210:0-50 280:50-0", Movimenti(Ultima()))
     End Sub
 
-    <Fact>
-    Public Sub UnRientroDalCampoVaNellaBancaDellaSede()
+    ''' <summary>300 euro come back from Nairobi's project to Nairobi's bank, as the menu opens the form.</summary>
+    Private Function Rientro(data As String) As List(Of Integer)
         Azienda.Campo("VariabiliComuni", "Id_sede") = 0
         Dim f = Apri("Transferhq_IE")
-        Compila(f, "Iddate=21/03/2024", "IdDataBilancio=21/03/2024", "DcProgetto=10000002", "ComboSede?", "DCBanca1=110", "DataCombo3=1001", "Description=Rientro", "NetTransferred=300", "grossbirr=300", "received=300", "CambiatiInforEuro=300", "ExchangeRate=1")
-        Dim n = Numeri(Clic(f, "Command1"))
-        Assert.Equal("110:300-0 200:0-300", Movimenti(Assert.Single(n)))
+        Compila(f, "Iddate=" & data, "IdDataBilancio=" & data, "DcProgetto=10000002", "ComboSede?", "DCBanca1=110", "DataCombo3=1001", "Description=Rientro", "NetTransferred=300", "grossbirr=300", "received=300", "CambiatiInforEuro=300", "ExchangeRate=1")
+        Return Numeri(Clic(f, "Command1"))
+    End Function
+
+    <Fact>
+    Public Sub UnRientroDalCampoVaNellaBancaDellaSede()
+        Assert.Equal("110:300-0 200:0-300", Movimenti(Assert.Single(Rientro("21/03/2024"))))
     End Sub
 
     <Fact>
@@ -214,5 +218,14 @@ Public Class TrasferimentiTraSediTests
         Compila(f, "DcProgetto=10000002", "DCBanca1=120", "DataCombo3=1001", "NetTransferred=400", "Grossbirr=400")
         Clic(f, "Command1")
         Assert.Equal("120:400-0 250:0-400", Movimenti(n(0)))
+    End Sub
+    <Fact>
+    Public Sub UnRientroDalCampoSiCorreggeDallaSuaMaschera()
+        Dim n = Rientro("31/03/2024")
+        Dim f = Correggi(n(0), "Transferhq_IE")
+        Assert.Equal(CStr(n(0)), Controllo(f, "Numerotransazione").Text)
+        Compila(f, "NetTransferred=250", "grossbirr=250", "received=250", "CambiatiInforEuro=250")
+        Clic(f, "Command1")
+        Assert.Equal("110:250-0 200:0-250", Movimenti(n(0)))
     End Sub
 End Class
