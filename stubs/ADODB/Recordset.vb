@@ -78,8 +78,8 @@ Public Class Recordset
         If LockType <> LockTypeEnum.adLockUnspecified Then Me.LockType = LockType
         Dim command = TryCast(Me.Source, Command)
         If command IsNot Nothing Then
-            ' A command brings its own connection and parameters.
-            If Not Given(mActive) Then mActive = command.ActiveConnection
+            ' A command brings its own connection and parameters; a connection kept from an earlier Open gives way to it.
+            If Not Given(ActiveConnection) Then mActive = command.ActiveConnection
             Dim ccn = TryCast(mActive, Connection)
             If ccn Is Nothing Then ccn = New Connection() : ccn.Open(CStr(mActive))
             command.LoadInto(Me, ccn)
