@@ -133,7 +133,8 @@ Public Class ResultSet
         w.Write(CUShort(Columns.Count))
         For Each c In Columns
             w.Write(0)
-            w.Write(CUShort(If(c.Identity, &H15, &H5)))
+            ' Nullable; updatability "unknown" (bits 2-3 = 2), which SqlClient reads as writable, so a grid bound to a result can be edited.
+            w.Write(CUShort(If(c.Identity, &H15, &H9)))
             Select Case c.Kind
                 Case ColKind.Int : w.Write(CByte(&H26)) : w.Write(CByte(c.Size))
                 Case ColKind.Bit : w.Write(CByte(&H68)) : w.Write(CByte(1))
