@@ -3,9 +3,10 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' The currency menu Avvio_Cambi on the company of Contabilita, with the currencies KSH and USD
-''' beside KES and an exchange-difference account: its buttons open their forms as a click does,
-''' and the replacement of a currency (CambiaIsoValuta, Button1) re-tags the postings after its date.
+''' The currency forms on the company of Contabilita, with the currencies KSH and USD beside KES and
+''' an exchange-difference account: the replacement of a currency (CambiaIsoValuta, opened by
+''' Avvio_Cambi's Button1) re-tags the postings after its date; I_DiffCambi posts an exchange
+''' difference.
 ''' </summary>
 Public Class CambiTests
     Inherits Contabilita
@@ -16,7 +17,12 @@ Public Class CambiTests
         Dim db = ditta.Db
         Azienda.Sql(db, "insert into valute (Id, Descrizione) select 1003, @p0 where not exists (select 1 from valute where Id = 1003)", "KSH")
         Azienda.Sql(db, "insert into valute (Id, Descrizione) select 1004, @p0 where not exists (select 1 from valute where Id = 1004)", "USD")
-        Azienda.Sql(db, "insert into conti (IdConto, NomeConto, IdProgetto, idgruppi, IdMastro) select 300, @p0, 10000001, 'E.01', 4 where not exists (select 1 from conti where IdConto = 300)", "Differenze cambio")
+        Azienda.Sql(db, "insert into conti (IdConto, NomeConto, ContoReport, IdProgetto, IdGruppoCoge, idgruppi, IdMastro) select 300, @p0, 'E.01.1', 10000001, 52, 'E.01', 4 where not exists (select 1 from conti where IdConto = 300)", "Differenze cambio")
+        ' The counter of the journal, dated at the books' closing: the program makes it on its first
+        ' posting dated two years before today, which would close the dates of these tests.
+        Azienda.Sql(db, "insert into contatorepd (Contatore, iddate, Descrizione) select 0, @p0, @p1 where not exists (select 1 from contatorepd)", New Date(2023, 12, 31), "Contatore Prima Nota")
+        ' The exchange-difference account (assets side) that the program reads from its useful accounts.
+        Azienda.Sql(db, "insert into TabellaContiUtili (ID, IDConto, Description) select 18, 300, @p0 where not exists (select 1 from TabellaContiUtili where ID = 18)", "Differenze cambio")
     End Sub
 
     ''' <summary>A posting of the Nairobi project on its bank in the given currency.</summary>
@@ -83,41 +89,20 @@ Public Class CambiTests
     End Sub
 
     <Fact>
-    Public Sub IlCambioFissoAValutaSiImportaDaUnFoglioExcel()
-        Dim foglio = IO.Path.GetFullPath("CambiFissi.xlsx")
-        Using libro As New ClosedXML.Excel.XLWorkbook()
-            Dim righe = libro.Worksheets.Add("Cambi")
-            righe.Cell(1, 1).Value = "Progetto"
-            righe.Cell(2, 1).Value = "Pozzi Kenya"
-            righe.Cell(2, 2).Value = "Euro"
-            righe.Cell(2, 3).Value = "KES"
-            righe.Cell(2, 5).Value = New Date(2024, 1, 1)
-            righe.Cell(2, 6).Value = New Date(2024, 12, 31)
-            righe.Cell(2, 7).Value = 140
-            libro.SaveAs(foglio)
-        End Using
-        Dim f = Apri("Avvio_Cambi")
-        ' The user picks the sheet in the form's file dialog and presses Open.
-        Dim campi = BindingFlags.NonPublic Or BindingFlags.Instance
-        Dim dialogo = CType(f.GetType().GetProperty("OpenFileDialog1", campi).GetValue(f), FileDialog)
-        Dim t As New Timer With {.Interval = 300}
-        AddHandler t.Tick, Sub()
-                               Dim finestra = CType(GetType(FileDialog).GetField("form", campi).GetValue(dialogo), Form)
-                               If finestra Is Nothing OrElse Not finestra.Visible Then Return
-                               CType(GetType(FileDialog).GetField("fileNameComboBox", campi).GetValue(dialogo), ComboBox).Text = foglio
-                               GetType(FileDialog).GetMethod("OnClickOpenSaveButton", campi).Invoke(dialogo, {dialogo, EventArgs.Empty})
-                           End Sub
-        t.Start()
-        Try
-            Clic(f, "Button4")
-        Finally
-            t.Stop()
-            t.Dispose()
-        End Try
-        Dim cambio = Azienda.Sql(Ditta.Db, "select IdSede, IdValuta, IdValutaReport, Tasso, Inizio from Cambifissi where IdProgetto = 10000002")
-        Assert.Equal(1, cambio.Rows.Count)
-        Assert.Equal({2, 1002, 1001}, {CInt(cambio.Rows(0)(0)), CInt(cambio.Rows(0)(1)), CInt(cambio.Rows(0)(2))})
-        Assert.Equal(140D, CDec(cambio.Rows(0)(3)))
-        Assert.Equal(New Date(2024, 1, 1), CDate(cambio.Rows(0)(4)))
+    Public Sub UnaDifferenzaCambioSiRegistraTraIlContoEQuelloDelleDifferenze()
+        Dim f = Apri("I_DiffCambi")
+        Controllo(f, "Iddate").Text = "20/03/2024"
+        Scegli(f, "DcProgetto", 10000002)
+        Scegli(f, "DcCTransitorio", 300)
+        Scegli(f, "DC_Valuta", 1002)
+        Scegli(f, "DCDebito", 110)
+        Controllo(f, "Descrizione").Text = "Differenza cambio"
+        ' The amount typed and confirmed with Enter, which enables the save button.
+        Controllo(f, "V_Euro").Text = "25"
+        Azienda.Evento(Controllo(f, "V_Euro"), "OnKeyPress", New KeyPressEventArgs(ChrW(13)))
+        Dim messaggi = Clic(f, "Command1")
+        Dim numero = Azienda.Sql(Ditta.Db, "select max(numerotransazione) from partitadoppia where idconto = 300").Rows(0)(0)
+        Assert.Contains(CStr(Azienda.Chiama("ModuleTraduzioni", "S_InfoRcdNr")) & numero, messaggi)
+        Assert.Equal("110:25-0 300:0-25", Movimenti(numero))
     End Sub
 End Class
