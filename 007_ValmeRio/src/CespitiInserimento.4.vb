@@ -17,7 +17,7 @@ Partial Class CespitiInserimento
         With GestisciExcel.MyXl.Application.Cells
             .Select()
             .WrapText = False
-            .VerticalAlignment = ModuliUniversali.xlCenter
+            .VerticalAlignment = Excel.Constants.xlCenter
         End With
         ' A1 lies inside the whole-sheet selection, so activating it keeps every cell selected.
         ' The font blocks below therefore apply to the whole sheet.
@@ -167,5 +167,51 @@ Partial Class CespitiInserimento
         GestisciExcel.MyXl.Application.Visible = False
     End Sub
 
+    Private Sub Salva()
+        Dim NomeFile As String
+
+        MyXl.Application.Visible = False
+        NomeFile = "Cespite" & Titolo.Text
+
+        SalvaXls(NomeFile)
+
+        Me.Cursor = Cursors.Default
+        Close_rrcd()
+    End Sub
+
+    Private Sub Datatransazione_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles DataTransazione.KeyPress
+        Dim Cancel As Boolean
+        Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
+        Dim appoggio As String
+
+        If KeyAscii = System.Windows.Forms.Keys.Return Or KeyAscii = System.Windows.Forms.Keys.Tab Then
+            appoggio = DataTransazione.Text
+            Call Formatta_data(appoggio, Cancel)
+            If Cancel = False And IsNt(appoggio) = False Then
+                With DataTransazione
+                    .Select(0, Len(.Text))
+                End With
+                DataTransazione.Focus()
+            ElseIf Cancel = True Then
+                DataTransazione.Text = appoggio
+                If CDate(DataTransazione.Text) < LaDataDef Then
+                    DataTransazione.Text = ""
+                Else
+                    DcProgettoL.Focus()
+                End If
+            End If
+        End If
+
+        eventArgs.KeyChar = Chr(KeyAscii)
+        If KeyAscii = 0 Then
+            eventArgs.Handled = True
+        End If
+    End Sub
+
+    Private Sub Datatransazione_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DataTransazione.Enter
+        With DataTransazione
+            .Select(0, Len(.Text))
+        End With
+    End Sub
 
 End Class

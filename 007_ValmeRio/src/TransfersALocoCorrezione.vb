@@ -9,6 +9,7 @@ Partial Friend Class TransfersALocoCorrezione
     Dim C_ContoSpese As Double
     Dim C_Valuta_1 As Double
     Dim C_Contatto As Double
+    Dim C_tasso, C_Transferred, C_received, C_bank As Decimal
 
     Public WithEvents TransfersChargeValuta As TextBox
     Public WithEvents ExchangeRate As TextBox
@@ -25,6 +26,10 @@ Partial Friend Class TransfersALocoCorrezione
     Public WithEvents DcSpese As ComboBox
     Public WithEvents ComboSede As ComboBox
     Public WithEvents DcProgetto As ComboBox
+
+    Public Sub New()
+        InitializeComponent()
+    End Sub
 
 
     Private Sub Carica_CoFinanziatore()
