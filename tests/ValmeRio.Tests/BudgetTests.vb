@@ -115,9 +115,6 @@ Public Class BudgetTests
         Dim g = CType(Controllo(f, "DataGrid1"), DataGridView)
         Dim riga = g.Rows.Cast(Of DataGridViewRow).First(Function(x) CStr(x.Cells("Italiano").Value) = "Banche")
         g.CurrentCell = riga.Cells("Inglese")
-        Dim tb = CType(riga.DataBoundItem, DataRowView).Row.Table
-        ' Under Mono every column read from the stand-in comes read-only (reported); SQL Server's are not.
-        tb.Columns("Inglese").ReadOnly = False
         CType(riga.DataBoundItem, DataRowView)("Inglese") = "Banks"
         Azienda.Evento(g, "OnCellEndEdit", New DataGridViewCellEventArgs(g.CurrentCell.ColumnIndex, riga.Index))
         Assert.Equal("Banks", CStr(Azienda.Sql(Ditta.Db, "select Inglese from dizionario where Italiano = @p0", "Banche").Rows(0)(0)))
