@@ -454,6 +454,10 @@ L0:
         Resume Next
 
     End Sub
+    Public Sub Keyboard_PRESS(ByVal KeyAscii As Integer)
+        ' Sends the key as if typed, to the control that has the focus.
+        System.Windows.Forms.SendKeys.Send(Chr(KeyAscii))
+    End Sub
     Public Sub EseguiSqlCommTmp(ByVal Stringa As String)
         On Error GoTo L0
         cn_temp.Execute(Stringa)
@@ -461,6 +465,11 @@ L0:
 L0:
         Resume Next
 
+    End Sub
+    ' Selects the current cell of the grid, so that the cell reached by the keys stands out.
+    Public Sub EvidenziaCella(ByRef Griglia As DataGridView, ByVal sender As Object, ByVal e As KeyEventArgs)
+        If Griglia Is Nothing OrElse Griglia.CurrentCell Is Nothing Then Exit Sub
+        Griglia.CurrentCell.Selected = True
     End Sub
     Public Function LoadBakControl(ByRef CD As OpenFileDialog, ByRef Filename As String) As Boolean
         On Error Resume Next
