@@ -819,7 +819,7 @@ Friend Class ChiusuraPatrimonialiBadge
         ' The account id comes from SelectedValue, and choosing an account reloads the balances at
         ' once.
         C_Conto = DataCombo2.SelectedValue
-        DataCombo2.Text = DataCombo2.SelectedItem.ToString
+        DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
         CaricaChiusure()
         DataReg.Focus()
     End Sub
@@ -1498,7 +1498,7 @@ Friend Class ChiusuraPatrimonialiBadge
     Private Sub DataCombo3_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles DataCombo3.SelectionChangeCommitted
         If DataCombo3.SelectedValue Is Nothing Then Exit Sub
         Id_Badge = DataCombo3.SelectedValue
-        DataCombo3.Text = DataCombo3.SelectedItem.ToString
+        DataCombo3.Text = DataCombo3.GetItemText(DataCombo3.SelectedItem)
         If Not IsNt(Id_Badge) Then
             Descrizione.Text = Descrizione.Text & F_Badge(Id_Badge) & " " & CaricaValore("contatti", "nomesocietà", "idcontatto", Id_Badge)
             DataCombo3.Text = F_Badge(Id_Badge) & " " & CaricaValore("contatti", "nomesocietà", "idcontatto", Id_Badge)

@@ -3,7 +3,8 @@ Imports Xunit
 
 ''' <summary>The closing forms of the area "chiusure": the interim closing of a project's
 ''' receivable (ChiusuraProgettiUltima), the opening entries' review (Movimenti_Apertura) and the
-''' closing of a contact's balances between projects (ChiusuraPatrimonialiC), opened from Avvio_contabilita.</summary>
+''' closing of a contact's balances between projects (ChiusuraPatrimonialiC) and of a badge account's
+''' balances (ChiusuraPatrimonialiBadge), opened from Avvio_contabilita.</summary>
 Public Class ChiusureMaschereTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
@@ -37,6 +38,15 @@ Public Class ChiusureMaschereTests
             For Each riga In {New Object() {10000001, 1, 0, 300}, New Object() {10000002, 2, 300, 0}}
                 Azienda.Sql(db, "insert into partitadoppia (NumeroTransazione, IdSede, DataTransazione, DataReport, IDConto, IdGruppo, IDContatto, IdProgetto, idprogettorendiconto, IdSedeCompetenza, IdSedeAmm, IdValuta, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi) values (700, 1, @p0, @p0, 370, 52, 5000, 10000001, @p1, @p2, @p2, 1001, @p3, @p4, @p3, @p4)", New Date(2024, 2, 10), riga(0), riga(1), riga(2), riga(3))
             Next
+            ' Badges in use (row 9 of TabellaUilityConti), a badge account (ContiBadge) with 200 advanced to
+            ' the badge B001, and the badge B002 of a second contact.
+            Azienda.Sql(db, "insert into conti (IdConto, NomeConto, ContoReport, IdChiave, IdProgetto, IdGruppoCoge, idgruppi, IdMastro, IDTipoConto) values (380, @p0, 'C.II.5', 'C.II.5', 10000001, 52, 'D.07', 2, 1)", "Anticipi al personale")
+            Azienda.Sql(db, "insert into ContiBadge (idConto) values (380)")
+            Azienda.Sql(db, "delete from TabellaUilityConti where id = 9")
+            Azienda.Sql(db, "insert into TabellaUilityConti (id, Lunghezza, descrizione) values (9, 1, @p0)", "Usa Badge")
+            Azienda.Sql(db, "insert into contatti (IdContatto, NomeSocietà, Badge) values (5001, @p0, 'B001')", "Mario Rossi")
+            Azienda.Sql(db, "insert into contatti (IdContatto, NomeSocietà, Badge) values (5002, @p0, 'B002')", "Anna Bianchi")
+            Azienda.Sql(db, "insert into partitadoppia (NumeroTransazione, IdSede, DataTransazione, DataReport, IDConto, IdGruppo, IDContatto, Badge, IdProgetto, idprogettorendiconto, IdSedeCompetenza, IdSedeAmm, IdValuta, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi, DValuta, AValuta) values (600, 1, @p0, @p0, 380, 52, 0, 'B001', 10000001, 10000001, 1, 1, 1001, 200, 0, 200, 0, 0, 0)", New Date(2024, 3, 1))
             ' The project's receivable of the first half of 2024.
             Azienda.Sql(db, "insert into partitadoppia (NumeroTransazione, IdSede, DataTransazione, DataReport, IDConto, IdProgetto, idprogettorendiconto, IdValuta, EuroDepositi, EuroPrelievi) values (800, 1, @p0, @p0, 300, 10000001, 10000002, 1001, 1000, 0)", New Date(2024, 3, 15))
             Azienda.Sql(db, "insert into TabellaContiUtili (id, IDConto, Description) values (1, 340, @p0)", "Apertura")
@@ -131,5 +141,23 @@ Public Class ChiusureMaschereTests
         Dim messaggi = Clic(f, "Command1")
         Assert.Contains(messaggi, Function(m) m.StartsWith(CStr(Azienda.Chiama("ModuleTraduzioni", "S_WrongDate"))))
         Assert.Equal(righe, Azienda.Sql(Ditta.Db, "select count(*) from partitadoppia").Rows(0)(0))
+    End Sub
+
+    <Fact>
+    Public Sub LaChiusuraBadgePassaIlSaldoAlNuovoBadge()
+        Clic(Apri("Avvio_contabilita"), "Button11")
+        Dim f = Azienda.Maschera("ChiusuraPatrimonialiBadge")
+        Assert.True(Azienda.Visibile("ChiusuraPatrimonialiBadge"))
+        Scegli(f, "DataCombo2", 380)
+        Assert.Equal("C.II.5 Anticipi al personale", Controllo(f, "DataCombo2").Text)
+        Assert.Equal(1, CType(Controllo(f, "DataGrid1"), DataGridView).Rows.Cast(Of DataGridViewRow).Count(Function(r) Not r.IsNewRow))
+        Controllo(f, "Descrizione").Text = "Badge "
+        Scegli(f, "DataCombo3", 5002)
+        Controllo(f, "DataReg").Text = "31/12/2024"
+        ' Ctrl+Z on the grid ticks every balance.
+        Azienda.ModaliChiuse(Sub() Azienda.Evento(Controllo(f, "DataGrid1"), "OnKeyUp", New KeyEventArgs(Keys.Control Or Keys.Z)))
+        Clic(f, "Command1")
+        Dim t = Azienda.Sql(Ditta.Db, "select idconto, badge, sum(eurodepositi - europrelievi) from partitadoppia where idconto = 380 group by idconto, badge order by badge")
+        Assert.Equal("380:B001:0 380:B002:200", String.Join(" ", t.Rows.Cast(Of DataRow).Select(Function(r) r(0) & ":" & r(1) & ":" & CDec(r(2)).ToString("0"))))
     End Sub
 End Class
