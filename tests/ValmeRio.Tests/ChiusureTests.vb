@@ -4,7 +4,8 @@ Imports Xunit
 ''' <summary>The closing forms of the area "chiusure": the interim closing of a project's
 ''' receivable (ChiusuraProgettiUltima), the opening entries' review (Movimenti_Apertura) and the
 ''' closing of a contact's balances between projects (ChiusuraPatrimonialiC) and of a badge account's
-''' balances (ChiusuraPatrimonialiBadge), opened from Avvio_contabilita.</summary>
+''' balances (ChiusuraPatrimonialiBadge), opened from Avvio_contabilita; the projects' last report
+''' (ProgettiRendiconto, opened by Avvio_budget).</summary>
 Public Class ChiusureMaschereTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
@@ -159,5 +160,21 @@ Public Class ChiusureMaschereTests
         Clic(f, "Command1")
         Dim t = Azienda.Sql(Ditta.Db, "select idconto, badge, sum(eurodepositi - europrelievi) from partitadoppia where idconto = 380 group by idconto, badge order by badge")
         Assert.Equal("380:B001:0 380:B002:200", String.Join(" ", t.Rows.Cast(Of DataRow).Select(Function(r) r(0) & ":" & r(1) & ":" & CDec(r(2)).ToString("0"))))
+    End Sub
+
+    <Fact>
+    Public Sub LUltimoRendicontoDiUnProgettoSiRegistraDallaSuaRiga()
+        Dim f = Apri("ProgettiRendiconto")
+        Dim griglia = CType(Controllo(f, "DataGrid1"), DataGridView)
+        Dim riga = griglia.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells("titolobreve").Value) = "Pozzi Kenya")
+        griglia.CurrentCell = riga.Cells("titolobreve")
+        Azienda.Evento(griglia, "OnDoubleClick", EventArgs.Empty)
+        Assert.Equal("Pozzi Kenya", Controllo(f, "progetto").Text)
+        Controllo(f, "Data").Text = "30/06/2024"
+        Controllo(f, "Number").Text = "1500"
+        Azienda.ModaliChiuse(Sub() Azienda.Evento(Controllo(f, "Number"), "OnKeyPress", New KeyPressEventArgs(ChrW(13))))
+        Dim t = Azienda.Sql(Ditta.Db, "select UltimoReport, dataRendiconto from progettitermine where ID = 10000002")
+        Assert.Equal(1500D, CDec(Assert.Single(t.Rows)(0)))
+        Assert.Equal(New Date(2024, 6, 30), CDate(t.Rows(0)(1)))
     End Sub
 End Class
