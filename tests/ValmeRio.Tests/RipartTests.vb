@@ -102,6 +102,15 @@ Public Class RipartTests
     End Sub
 
     <Fact>
+    Public Sub SenzaIlDirittoDiInserireLaRipartizioneNonSiApre()
+        Azienda.Campo("AbilitazioneUtente", "AB_Inserisci") = False
+        Apri("Avvio_contabilita")
+        Dim messaggi = Clic(Azienda.Maschera("Avvio_contabilita"), "Command2")
+        Assert.Contains(CStr(Azienda.Chiama("ModuleTraduzioni", "S_NonAutorizzato")), messaggi)
+        Assert.False(Azienda.Visibile("RipartizioneSpese"))
+    End Sub
+
+    <Fact>
     Public Sub UnAcquistoRegistraFornitoreECosto()
         Dim f = Acquisto("15/03/2024")
         Dim messaggi = Clic(f, "Command2")
