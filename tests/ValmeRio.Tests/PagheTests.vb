@@ -78,4 +78,23 @@ Public Class PagheTests
         Assert.Contains(CStr(Azienda.Chiama("ModuleTraduzioni", "S_WrongDate")), Clic(f, "Command1"))
         Assert.Equal(prima, Azienda.Sql(Ditta.Db, "select count(*) from partitadoppia").Rows(0)(0))
     End Sub
+
+    <Fact>
+    Public Sub NotaDiDebitoCercataEApertaPerLaCorrezione()
+        For Each nota In {New Object() {71, 501}, New Object() {72, 502}}
+            Azienda.Sql(Ditta.Db, "insert into NoteDiDebito (IDNota, IDConto, DataNotaDebito, IdNumeroTransazioneRegistrato, IdSedeRegistrato) values (@p0, 100, @p1, @p2, 1)", nota(0), New Date(2024, 4, 1), nota(1))
+        Next
+        Azienda.Sql(Ditta.Db, "insert into partitadoppia (NumeroTransazione, DataTransazione, DataReport, IdConto, EuroDepositi, EuroPrelievi, idprogettorendiconto, IdValuta, IdSede) values (502, @p0, @p0, 100, 50, 0, 10000001, 1001, 1)", New Date(2024, 4, 1))
+        Clic(Apri("Avvio_NoteDebito"), "Command4")
+        Dim f = Azienda.Maschera("NoteDiDebitoModifica")
+        Dim griglia = CType(Controllo(f, "DataGrid1"), DataGridView)
+        Controllo(f, "Numero_Ricerca").Text = "72"
+        Azienda.Evento(Controllo(f, "Numero_Ricerca"), "OnKeyPress", New KeyPressEventArgs(ChrW(13)))
+        Assert.Equal({72}, griglia.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) CInt(r.Cells("IDNota").Value)))
+        griglia.CurrentCell = griglia.Rows(0).Cells(0)
+        Azienda.ModaliChiuse(Sub() Azienda.Evento(griglia, "OnDoubleClick", EventArgs.Empty))
+        Assert.Equal("502", Controllo(f, "Nrmov").Text)
+        Clic(f, "Command2")
+        Assert.True(Azienda.Visibile("NoteDebitoProgettoCorreggi"))
+    End Sub
 End Class
