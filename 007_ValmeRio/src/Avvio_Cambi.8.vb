@@ -163,4 +163,28 @@ MyError:
         ' The form is hidden, not closed, so its fields keep their values.
         Me.Hide()
     End Sub
+    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
+        Dim Frmname As String = "Cambi_ApplicaInforEuroFree"
+        LoadForm(Frmname, True)
+        Me.Hide()
+    End Sub
+    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
+        Dim Frmname As String = "Cambi_ApplicaUICFree"
+        LoadForm(Frmname, True)
+        Me.Hide()
+    End Sub
+    Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
+        ' The fixed rates of the projects come from an Excel sheet into the Cambifissi table.
+        If AB_Inserisci = False Then
+            MsgBox(S_NonAutorizzato)
+            Exit Sub
+        End If
+        OpenFileDialog1.Filter = "Excel files | *.xlsx"
+        If OpenFileDialog1.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then
+            Exit Sub
+        End If
+        Me.Cursor = System.Windows.Forms.Cursors.AppStarting
+        ImportaCambiAValuta(OpenFileDialog1.FileName)
+        Me.Cursor = System.Windows.Forms.Cursors.Default
+    End Sub
 End Class
