@@ -97,4 +97,25 @@ Public Class PagheTests
         Clic(f, "Command2")
         Assert.True(Azienda.Visibile("NoteDebitoProgettoCorreggi"))
     End Sub
+
+    <Fact>
+    Public Sub CespiteRegistratoSenzaMovimento()
+        Azienda.Sql(Ditta.Db, "insert into stati (DescStato) values (@p0)", "Kenya")
+        Dim stato = CInt(Azienda.Sql(Ditta.Db, "select max(IdStato) from stati").Rows(0)(0))
+        For Each conto In {New Object() {401, "Attrezzature", 10000002}, New Object() {402, "Recupero cespiti", 10000001}}
+            Azienda.Sql(Ditta.Db, "insert into conti (IdConto, NomeConto, ContoReport, IdChiave, IdProgetto, IdMastro, IDTipoConto) values (@p0, @p1, @p2, @p2, @p3, 4, 1)", conto(0), conto(1), "B.02." & CStr(conto(0)), conto(2))
+        Next
+        Azienda.Sql(Ditta.Db, "insert into TabellaContiUtiliTransfersHq (id, IDConto, Description) values (20, 402, @p0)", "Recupero")
+        Dim f = Apri("CespitiInserimento")
+        For Each campo In {New String() {"Descrizione", "Generatore"}, New String() {"Titolo", "GEN1"}, New String() {"Marca", "Honda"}, New String() {"Prezzo", "1500"}, New String() {"Quantita", "2"}, New String() {"QuotaAmm", "20"}}
+            Controllo(f, campo(0)).Text = campo(1)
+        Next
+        Scegli(f, "DCStato", stato)
+        Scegli(f, "DcProgettoL", 10000002)
+        Azienda.Evento(Controllo(f, "DCBItem"), "OnEnter", EventArgs.Empty)
+        Scegli(f, "DCBItem", 401)
+        Clic(f, "Command2")
+        Dim t = Azienda.Sql(Ditta.Db, "select IdProgetto, IDConto, IDFondo, Importo, NumeroTransazione from cespiti where Descrizione = @p0", "Generatore")
+        Assert.Equal("10000002 401 402 3000 -1", String.Join(" ", CType(Assert.Single(t.Rows), DataRow).ItemArray.Select(Function(v) CDec(v).ToString("0"))))
+    End Sub
 End Class
