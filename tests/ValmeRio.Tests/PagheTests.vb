@@ -118,4 +118,55 @@ Public Class PagheTests
         Dim t = Azienda.Sql(Ditta.Db, "select IdProgetto, IDConto, IDFondo, Importo, NumeroTransazione from cespiti where Descrizione = @p0", "Generatore")
         Assert.Equal("10000002 401 402 3000 -1", String.Join(" ", CType(Assert.Single(t.Rows), DataRow).ItemArray.Select(Function(v) CDec(v).ToString("0"))))
     End Sub
+
+    <Fact>
+    Public Sub PersonaleRegistraECancellaUnContratto()
+        Azienda.Sql(Ditta.Db, "insert into contatti (IdContatto, NomeSocietà, Badge, IdTipoAnagrafica, Chiuso) values (40, @p0, '', 4, 0)", "Mario Rossi")
+        Azienda.Sql(Ditta.Db, "insert into funzione (DescrizioneFunzione) values (@p0)", "Autista")
+        Azienda.Sql(Ditta.Db, "insert into tipocontributo (IdTipoContributo, TipoContributo) values (1, @p0)", "Locale")
+        Azienda.Sql(Ditta.Db, "insert into conti (IdConto, NomeConto, ContoReport, IdChiave, IdProgetto, IdMastro, IDTipoConto) values (400, @p0, 'B.01.1', 'B.01.1', 10000002, 4, 1)", "Personale locale")
+        Dim f = Apri("Personale")
+        Scegli(f, "DcProgetto", 10000002)
+        Scegli(f, "ComboSede", 2)
+        Scegli(f, "DataCombo3", 40)
+        Scegli(f, "DataCombo1", CInt(Azienda.Sql(Ditta.Db, "select max(IdFunzione) from funzione").Rows(0)(0)))
+        Scegli(f, "DataCombo2", 1)
+        Scegli(f, "DCBItem", 400)
+        Scegli(f, "DCValute", 1002)
+        For Each d In {New String() {"DataStart", "01012024"}, New String() {"DataFine", "31122024"}}
+            Controllo(f, d(0)).Text = d(1)
+            Azienda.Evento(Controllo(f, d(0)), "OnKeyPress", New KeyPressEventArgs(ChrW(13)))
+        Next
+        Assert.Equal("2024", Controllo(f, "Anno").Text)
+        Controllo(f, "salario").Text = "100"
+        Controllo(f, "Mese0").Text = "100"
+        Clic(f, "Command2")
+        Dim t = Azienda.Sql(Ditta.Db, "select idcontatto, idprogetto, idconto, anno, importo from personale")
+        Assert.Equal("40 10000002 400 2024 100", String.Join(" ", t.Rows(0).ItemArray.Select(Function(v) CDec(v).ToString("0"))))
+        Assert.Equal("", Controllo(f, "DataCombo3").Text)
+        Dim griglia = CType(Controllo(f, "DataGrid1"), DataGridView)
+        griglia.CurrentCell = griglia.Rows(0).Cells.Cast(Of DataGridViewCell).First(Function(c) c.Visible)
+        Azienda.Evento(griglia, "OnDoubleClick", EventArgs.Empty)
+        Assert.Equal("Mario Rossi", Controllo(f, "DataCombo3").Text)
+        Azienda.Campo("AbilitazioneUtente", "AB_Cancella") = False
+        Assert.Contains(CStr(Azienda.Chiama("ModuleTraduzioni", "S_NonAutorizzato")), Clic(f, "Command3"))
+        Azienda.Campo("AbilitazioneUtente", "AB_Cancella") = True
+        Si(Sub() CType(Controllo(f, "Command3"), Button).PerformClick())
+        Assert.Empty(Azienda.Sql(Ditta.Db, "select * from personale").Rows)
+    End Sub
+
+    Private Shared Sub Si(lavoro As Action)
+        Dim t As New Timer With {.Interval = 200}
+        AddHandler t.Tick, Sub()
+                               For Each m As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                   If m.GetType().Name = "MessageBoxForm" Then m.DialogResult = DialogResult.Yes : m.Close()
+                               Next
+                           End Sub
+        t.Start()
+        Try
+            lavoro()
+        Finally
+            t.Dispose()
+        End Try
+    End Sub
 End Class
