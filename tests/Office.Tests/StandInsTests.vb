@@ -66,10 +66,14 @@ Public Class StandInsTests
     ''' dialog, OK in a message box) as a user would; returns the dialogs' titles and texts.</summary>
     Private Shared Function ConDialoghi(lavoro As Action) As List(Of String)
         Dim visti As New List(Of String)
+        Dim attese As New Dictionary(Of Form, Integer)
         Dim t As New Timer With {.Interval = 200}
         AddHandler t.Tick, Sub()
                                For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                   If f.Modal Then
+                                   ' A file dialog fills its folder list from a thread of its own, which fails
+                                   ' the run if the dialog closes first: each dialog stays open a second.
+                                   If f.Modal Then attese(f) = If(attese.ContainsKey(f), attese(f), 0) + 1
+                                   If f.Modal AndAlso attese(f) > 5 Then
                                        Dim testo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)?.GetValue(f)
                                        visti.Add(f.Text & If(testo Is Nothing, "", ": " & CStr(testo)))
                                        If f.AcceptButton IsNot Nothing Then f.AcceptButton.PerformClick() Else f.Close()
