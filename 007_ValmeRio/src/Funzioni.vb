@@ -371,7 +371,7 @@ L1:
 		
 		
 		NomeUtente = Space(255)
-        Dim L_Utente As String = Nothing
+        Dim L_Utente As String = ""
         Dim TT As Integer = 255
         ' The buffer is filled up to a null character, so the text is cut at the first null.
         WNetGetUserA(L_Utente, NomeUtente, TT)
