@@ -18,6 +18,8 @@ Public Class IpdTests
         Azienda.ModaliChiuse(Sub() Azienda.Chiama("ApriDbSede", "Apri_Sede", ditta.Id))
         Azienda.Chiama("Identificasede", "IdSedeGlobal")
         Azienda.Campo("AbilitazioneUtente", "AB_Inserisci") = True
+        ' A user without the right to post before the fiscal-year close, whatever an earlier test left.
+        Azienda.Campo("AbilitazioneUtente", "AB_DataBilancio") = False
         If Azienda.Sql(ditta.Db, "select * from conti").Rows.Count = 0 Then
             Azienda.Sql(ditta.Db, "insert into progetti (ID, TitoloBreve, Chiuso, IdSede, IdDataBilancio) values (10000001, @p0, 0, 1, @p1)", "Sede", New Date(2023, 12, 31))
             Azienda.Sql(ditta.Db, "insert into elencosedi (IdSede, Città) values (1, @p0)", "Roma")
