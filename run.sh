@@ -145,7 +145,9 @@ test)
         server "$w" "$w/sqldata"
         # The runner works in the test's own folder: C: there is the working folder's.
         ln -sfn "$w/C:" "$(dirname "$dll")/C:"
-        (cd "$w" && mono "$XUNIT" "$dll" -parallel none -noshadow) || status=1
+        # No app domain: Mono's unloading of one can hang the runner after the last test, and a
+        # hung run stops at the time limit.
+        (cd "$w" && timeout -k 30 600 mono "$XUNIT" "$dll" -parallel none -noshadow -appdomains denied) || status=1
         kill "$SERVER_PID"; wait "$SERVER_PID" 2>/dev/null || true
     done
     exit $status

@@ -39,7 +39,7 @@ Public Class BackupTests
         Sql("cogedatiazienda", "IF OBJECT_ID('link_programma') IS NULL CREATE TABLE [link_programma] ([id] [int] IDENTITY (1, 1) NOT NULL, [NomeAzienda] [varchar] (255) NULL, [Stringa_connessione_sql] [nvarchar] (255) NULL, [Nserver] [nvarchar] (250) NULL, [dbname] [nvarchar] (50) NULL, [Npassw] [nvarchar] (50) NULL, [ultimo] bit not null default '0')")
         Dim a = Azienda("Ditta Uno"), b = Azienda("Ditta Due")
 
-        Dim info As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ZenvoNix.exe") & """") With {.UseShellExecute = False}
+        Dim info As New ProcessStartInfo("mono", """" & Path.Combine(Path.GetDirectoryName(GetType(BackupTests).Assembly.Location), "ZenvoNix.exe") & """") With {.UseShellExecute = False}
         Using p = Process.Start(info)
             If Not p.WaitForExit(120000) Then p.Kill()
             Assert.True(p.HasExited AndAlso p.ExitCode = 0, "ZenvoNix did not end by itself")
