@@ -145,9 +145,12 @@ test)
         server "$w" "$w/sqldata"
         # The runner works in the test's own folder: C: there is the working folder's.
         ln -sfn "$w/C:" "$(dirname "$dll")/C:"
-        # No app domain: Mono's unloading of one can hang the runner after the last test, and a
-        # hung run stops at the time limit.
-        (cd "$w" && timeout -k 30 600 mono "$XUNIT" "$dll" -parallel none -noshadow -appdomains denied) || status=1
+        # The runner makes no app domain (Mono's unloading of one can hang it after the last test):
+        # a copy of it runs from the test's folder with the test's config, and a hung run stops
+        # at the time limit.
+        cp -n "$(dirname "$XUNIT")"/xunit.* "$(dirname "$dll")/"
+        cp "$dll.config" "$(dirname "$dll")/xunit.console.exe.config" 2>/dev/null || true
+        (cd "$w" && timeout -k 30 600 mono "$(dirname "$dll")/xunit.console.exe" "$dll" -parallel none -noshadow -appdomains denied) || status=1
         kill "$SERVER_PID"; wait "$SERVER_PID" 2>/dev/null || true
     done
     exit $status
