@@ -2,6 +2,7 @@ Option Strict Off
 Option Explicit On
 Imports VB = Microsoft.VisualBasic
 Imports System.Data.OleDb
+Imports Microsoft.Office.Interop.Access.AcView
 Partial Friend Class Avvia_Bilanci
 	Inherits System.Windows.Forms.Form
 

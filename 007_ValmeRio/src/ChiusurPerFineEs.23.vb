@@ -467,4 +467,9 @@ salta:
             Me.Command2C_Trasf.Focus()
         End If
     End Sub
+
+    ''' <summary>Ctrl+C on the transfers grid: its selected cells go to the clipboard, with the headers.</summary>
+    Private Sub DataToClipboard_da_giraconti()
+        Clipboard.SetDataObject(DataGridC_Trasf.GetClipboardContent)
+    End Sub
 End Class

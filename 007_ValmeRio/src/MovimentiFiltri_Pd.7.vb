@@ -563,4 +563,12 @@ Partial Friend Class MovimentiFiltri_Pd
 			AvereRendiconto.Focus()
 		End If
 	End Sub
+
+	''' <summary>
+	''' Shows the budget item chosen from the sub-accounts grid in its box, as Ordine (budget item
+	''' and details in the order the caller picked) names it, as VisualizzaFiltri does.
+	''' </summary>
+	Private Sub SelectVisualizza_Scadenziario(ByVal Ordine As String)
+		DataConti.Text = CaricaValore("gruppicoge", Ordine, "idgruppo", C_gruppoMastro)
+	End Sub
 End Class
