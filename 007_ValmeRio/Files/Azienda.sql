@@ -5000,6 +5000,9 @@ CREATE TABLE  progetti (
 [IdDateStart] [datetime] NULL,
 [IdDateProroga] [datetime] NULL,
 [IdDateEnd] [datetime] NULL,
+-- The project's closing date, which the year-end closing form (ChiusurPerFineEs) shows and edits;
+-- no schema builder of the parts adds it.
+[IdDataChiusuraBil] [datetime] NULL,
 [Report] [smallint] NULL,
 [ProjectLocation] [nvarchar](255) NULL,
 [KindOfProject] [nvarchar](255) NULL,
