@@ -119,4 +119,35 @@ Public Class BudgetTests
         Azienda.Evento(g, "OnCellEndEdit", New DataGridViewCellEventArgs(g.CurrentCell.ColumnIndex, riga.Index))
         Assert.Equal("Banks", CStr(Azienda.Sql(Ditta.Db, "select Inglese from dizionario where Italiano = @p0", "Banche").Rows(0)(0)))
     End Sub
+
+    ''' <summary>The budget report's Analysis on the project's first interim: the cash figures go to a
+    ''' workbook that the Save dialog (pressed as the user presses it) writes as the project's CashA file.</summary>
+    <Fact>
+    Public Sub AnalysisSalvaLaCassaDelProgetto()
+        Azienda.Sql(Ditta.Db, "update progetti set IdDateStart = @p0, IdDateEnd = @p1, IdDateProroga = @p1 where ID = 10000001", New Date(2024, 1, 1), New Date(2024, 12, 31))
+        Azienda.Sql(Ditta.Db, "insert into datereport (id, KindOfReport, periodo, IdData) values (10000001, 'Report', 1, @p0)", New Date(2024, 6, 30))
+        Dim f = Apri("Gestione_BudgetReportAndSALExtra")
+        Scegli(f, "DCInterim", CInt(Azienda.Sql(Ditta.Db, "select IdAutoNumber from datereport where id = 10000001").Rows(0)(0)))
+        Controllo(f, "DataInizio").Text = "01/01/2024"
+        ' The Save dialog opens on a folder of the test's own.
+        Dim cartella = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), Ditta.Db)).FullName
+        CType(Azienda.Campo("GestisciExcel", "CommonDialog1"), FileDialog).InitialDirectory = cartella
+        Dim salva As New Timer With {.Interval = 1000}
+        AddHandler salva.Tick, Sub()
+                                   For Each d As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                       If d.Modal AndAlso d.AcceptButton IsNot Nothing AndAlso d.GetType().Name <> "MessageBoxForm" Then d.AcceptButton.PerformClick()
+                                   Next
+                               End Sub
+        salva.Start()
+        Try
+            Clic(f, "Command39")
+        Finally
+            salva.Dispose()
+        End Try
+        Using libro As New ClosedXML.Excel.XLWorkbook(IO.Path.Combine(cartella, "CashAONG.xlsx"))
+            Dim foglio = libro.Worksheet("ExpForm")
+            Dim colonna = foglio.Row(1).CellsUsed().Single(Function(c) c.GetString().ToLower() = "idprogetto").Address.ColumnNumber
+            Assert.Equal(10000001.0, foglio.Cell(2, colonna).GetDouble())
+        End Using
+    End Sub
 End Class
