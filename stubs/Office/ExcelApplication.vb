@@ -494,9 +494,26 @@ Namespace Global.Microsoft.Office.Interop.Excel
         ' Pastes what Copy put on the clipboard at Destination, or at the active cell.
         Public Sub Paste(Optional Destination As Object = Nothing, Optional Link As Object = Nothing)
             Dim source = Book.App.Clipboard
-            If source Is Nothing Then Throw New COMException("Paste method of Worksheet class failed")
             Dim target = If(TryCast(Destination, Range), Active)
-            source.CopyTo(target, True)
+            If source IsNot Nothing Then source.CopyTo(target, True) : Return
+            ' Otherwise what the program put on the system clipboard (a grid's GetClipboardContent):
+            ' rows of tab-separated text, from the target cell on, numbers and dates typed as Excel
+            ' types them.
+            Dim testo = System.Windows.Forms.Clipboard.GetText()
+            If String.IsNullOrEmpty(testo) Then Throw New COMException("Paste method of Worksheet class failed")
+            Dim righe = testo.Replace(vbCrLf, vbLf).TrimEnd(ChrW(10)).Split(ChrW(10))
+            For r = 0 To righe.Length - 1
+                Dim celle = righe(r).Split(ChrW(9))
+                For c = 0 To celle.Length - 1
+                    Dim numero As Double, data As Date, v As Object = celle(c)
+                    If Double.TryParse(celle(c), numero) Then
+                        v = numero
+                    ElseIf Date.TryParse(celle(c), data) Then
+                        v = data
+                    End If
+                    Excel.Range.SetCell(XL.Cell(target.R1 + r, target.C1 + c), If(celle(c) = "", Nothing, v))
+                Next
+            Next
         End Sub
     End Class
 

@@ -126,6 +126,7 @@ Partial Public Class Session
 
     ''' A T-SQL expression, query or statement tail as SQLite reads it.
     Public Function Expr(t As List(Of Tok)) As List(Of Tok)
+        t = NestJoins(t)
         Dim units As New List(Of List(Of Tok))   ' each an operand piece or one operator/keyword
         Dim atom As New List(Of Boolean)
         Dim limit As String = Nothing
@@ -396,5 +397,72 @@ Partial Public Class Session
     ''' A type as written in CONVERT or CAST: "varchar(10)", "datetime".
     Private Shared Function TypeText(t As List(Of Tok)) As String
         Return String.Join("", t.Select(Function(x) x.Text)).Replace("'", "")
+    End Function
+
+    ''' A FROM clause whose join takes a join as its right side, "a JOIN b JOIN c ON x ON y", gets the
+    ''' parentheses SQLite needs to read it, "a JOIN (b JOIN c ON x) ON y"; other clauses stay as they are.
+    Private Shared Function NestJoins(t As List(Of Tok)) As List(Of Tok)
+        Dim clauseEnd = {"WHERE", "GROUP", "ORDER", "HAVING", "UNION", "EXCEPT", "INTERSECT", "OPTION", "FOR"}
+        Dim r As New List(Of Tok)
+        Dim i = 0
+        While i < t.Count
+            r.Add(t(i))
+            If t(i).IsOp("(") Then
+                Dim j = Lexer.Close(t, i)
+                r.AddRange(t.GetRange(i + 1, j - i))
+                i = j + 1
+                Continue While
+            End If
+            i += 1
+            If Not t(i - 1).Is_("FROM") Then Continue While
+            Dim k = i
+            While k < t.Count AndAlso Not (t(k).Kind = TK.Word AndAlso clauseEnd.Contains(t(k).Up))
+                k = If(t(k).IsOp("("), Lexer.Close(t, k) + 1, k + 1)
+            End While
+            Dim f = t.GetRange(i, k - i), p = 0
+            While p < f.Count
+                r.AddRange(JoinSource(f, p))
+                If p < f.Count Then r.Add(f(p)) : p += 1 ' a comma between sources
+            End While
+            i = k
+        End While
+        Return r
+    End Function
+
+    Private Shared Function JoinStart(f As List(Of Tok), p As Integer) As Integer
+        ' How many tokens the join operator at p has (INNER JOIN, LEFT OUTER JOIN, CROSS APPLY ...), or 0.
+        Dim n = 0
+        While p + n < f.Count AndAlso f(p + n).Is_("INNER", "LEFT", "RIGHT", "FULL", "CROSS", "OUTER")
+            n += 1
+        End While
+        If p + n < f.Count AndAlso f(p + n).Is_("JOIN", "APPLY") Then Return n + 1
+        Return 0
+    End Function
+
+    ''' Tokens from p up to the next join operator, ON or comma at this level.
+    Private Shared Function Piece(f As List(Of Tok), ByRef p As Integer) As List(Of Tok)
+        Dim r As New List(Of Tok)
+        While p < f.Count AndAlso JoinStart(f, p) = 0 AndAlso Not (r.Count > 0 AndAlso f(p).Is_("ON")) AndAlso Not f(p).IsOp(",")
+            Dim n = If(f(p).IsOp("("), Lexer.Close(f, p) + 1, p + 1)
+            r.AddRange(f.GetRange(p, n - p))
+            p = n
+        End While
+        Return r
+    End Function
+
+    Private Shared Function JoinSource(f As List(Of Tok), ByRef p As Integer) As List(Of Tok)
+        Dim r = Piece(f, p)
+        While p < f.Count AndAlso JoinStart(f, p) > 0
+            Dim n = JoinStart(f, p)
+            r.AddRange(f.GetRange(p, n)) : p += n
+            Dim right = JoinSource(f, p)
+            If right.Any(Function(x) x.Is_("JOIN")) AndAlso Not right(0).IsOp("(") Then
+                r.Add(New Tok(TK.Op, "(")) : r.AddRange(right) : r.Add(New Tok(TK.Op, ")"))
+            Else
+                r.AddRange(right)
+            End If
+            If p < f.Count AndAlso f(p).Is_("ON") Then r.AddRange(Piece(f, p))
+        End While
+        Return r
     End Function
 End Class
