@@ -46,7 +46,6 @@ Partial Class FormRefreshLinks
         'ToolTip1
         '
         Me.ToolTip1.Active = True
-        CType(Me.ProgressBar1, System.ComponentModel.ISupportInitialize).BeginInit()
         '
         'FormRefreshLinks
         '
@@ -216,7 +215,6 @@ Partial Class FormRefreshLinks
         Me.Controls.Add(Me.Label1)
         Me.Controls.Add(Me.lblCompanyProduct)
         Me.Controls.Add(Me.lblVersion)
-        CType(Me.ProgressBar1, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)
         Me.PerformLayout()
 
