@@ -16,7 +16,7 @@ Partial Public Class ImportaFE
     Private Sub SalvaRighe()
 
         On Error GoTo L0
-        C_Valuta = CaricaValore("Valute", "ID", "Descrizione", C_ISOVal)
+        C_Valuta = CaricaLikeStr("Valute", "ID", "Descrizione", C_ISOVal)
         C_DataTransazione = C_Data
 
         DataDoc.Text = C_Data

@@ -4,7 +4,8 @@ Imports Xunit
 
 ''' <summary>
 ''' The VAT jobs of 005 on a company made on the stand-in, through the forms' own code: the VAT
-''' register print, which reaches Access (the stand-in writes C:\coge\Reports\&lt;report&gt;.txt).
+''' register print, which reaches Access (the stand-in writes C:\coge\Reports\&lt;report&gt;.txt), the
+''' monthly settlement and the e-invoice import.
 ''' </summary>
 Public Class IvaTests
     Implements IClassFixture(Of Azienda), IDisposable
@@ -120,4 +121,58 @@ Public Class IvaTests
         Assert.Equal(-22D, CDec(iva.Rows(0)(1)))
         Assert.Contains("Report: LiquidazioneIvaEuro2023", File.ReadAllText("C:/coge/Reports/LiquidazioneIvaEuro2023.txt"))
     End Sub
+
+    ''' <summary>An e-invoice (FatturaPA XML) imported as the user does it: Import, Yes, then the file
+    ''' typed in the Open dialog; the form shows the document's total and the detail lines' totals.</summary>
+    <Fact>
+    Public Sub LaFatturaElettronicaImportataMostraTotaleERighe()
+        Dim xml = Path.Combine(Path.GetTempPath(), Ditta.Db & ".xml")
+        File.WriteAllLines(xml, {"<?xml version=""1.0"" encoding=""UTF-8""?>", "<p:FatturaElettronica versione=""FPR12"">",
+            "<FatturaElettronicaHeader>", "<CedentePrestatore>", "<DatiAnagrafici>", "<IdFiscaleIVA>", "<IdPaese>IT</IdPaese>",
+            "<IdCodice>01234567890</IdCodice>", "</IdFiscaleIVA>", "<Anagrafica>", "<Denominazione>Fornitore Acqua</Denominazione>",
+            "</Anagrafica>", "</DatiAnagrafici>", "</CedentePrestatore>", "</FatturaElettronicaHeader>", "<FatturaElettronicaBody>",
+            "<DatiGenerali>", "<DatiGeneraliDocumento>", "<TipoDocumento>TD01</TipoDocumento>", "<Divisa>EUR</Divisa>",
+            "<Data>2024-03-15</Data>", "<Numero>15</Numero>", "<ImportoTotaleDocumento>122.00</ImportoTotaleDocumento>",
+            "</DatiGeneraliDocumento>", "</DatiGenerali>", "<DatiBeniServizi>", "<DettaglioLinee>", "<NumeroLinea>1</NumeroLinea>",
+            "<Descrizione>Acqua</Descrizione>", "<Quantita>1.00</Quantita>", "<PrezzoUnitario>100.00</PrezzoUnitario>",
+            "<PrezzoTotale>100.00</PrezzoTotale>", "<AliquotaIVA>22.00</AliquotaIVA>", "</DettaglioLinee>", "<DatiRiepilogo>",
+            "<AliquotaIVA>22.00</AliquotaIVA>", "<ImponibileImporto>100.00</ImponibileImporto>", "<Imposta>22.00</Imposta>",
+            "<EsigibilitaIVA>I</EsigibilitaIVA>", "</DatiRiepilogo>", "</DatiBeniServizi>", "<DatiPagamento>",
+            "<CondizioniPagamento>TP02</CondizioniPagamento>", "<DettaglioPagamento>", "<ModalitaPagamento>MP05</ModalitaPagamento>",
+            "<DataScadenzaPagamento>2024-04-14</DataScadenzaPagamento>", "<ImportoPagamento>122.00</ImportoPagamento>",
+            "</DettaglioPagamento>", "</DatiPagamento>", "</FatturaElettronicaBody>", "</p:FatturaElettronica>"})
+        ' The invoice's currency (Divisa EUR) is found among the company's currencies by its name's start.
+        Dati("DELETE FROM Valute")
+        Dati("INSERT INTO Valute (ID, Descrizione) VALUES (1001, @p0)", "Euro")
+        Dim f = Azienda.Maschera("ImportaFE")
+        Azienda.ModaliChiuse(Sub() f.Show())
+        Dim apri As New Timer With {.Interval = 1000}
+        AddHandler apri.Tick, Sub()
+                                  For Each d As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                      If d.Modal AndAlso d.AcceptButton IsNot Nothing AndAlso d.GetType().Name <> "MessageBoxForm" Then
+                                          For Each c In AllControls(d).Where(Function(x) x.Text = "*.xml")
+                                              c.Text = xml
+                                          Next
+                                          d.AcceptButton.PerformClick()
+                                      End If
+                                  Next
+                              End Sub
+        apri.Start()
+        Try
+            Azienda.ModaliChiuse(Sub() Azienda.Controllo(Of Button)(f, "Button2").PerformClick(), DialogResult.Yes)
+        Finally
+            apri.Dispose()
+        End Try
+        Assert.Equal("122,00", Azienda.Controllo(Of TextBox)(f, "TFatt").Text)
+        Assert.Equal("100,00", Azienda.Controllo(Of TextBox)(f, "TImpDett").Text)
+    End Sub
+
+    Private Shared Iterator Function AllControls(c As Control) As IEnumerable(Of Control)
+        For Each x As Control In c.Controls
+            Yield x
+            For Each y In AllControls(x)
+                Yield y
+            Next
+        Next
+    End Function
 End Class
