@@ -94,7 +94,9 @@ Public Class StandInsTests
     Public Sub UnaQueryEsportataInExcelSiSalvaInUnaCartellaLeggibile()
         Dim db = NuovoDb()
         ApriCn(db)
-        Dim uscita = Path.Combine(Path.GetTempPath(), db & ".xlsx")
+        ' A folder of its own: the Save dialog lists the folder it opens on, and a crowded temp
+        ' folder makes Mono's list too large for the X server (BadAlloc).
+        Dim uscita = Path.Combine(Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), db)).FullName, db & ".xlsx")
 
         Dim dialoghi = ConDialoghi(Sub()
                                        Chiama("GestisciExcel", "GetExcel", "C:\Coge\Files\ExpForm.xlsx")

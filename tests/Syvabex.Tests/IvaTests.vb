@@ -126,7 +126,7 @@ Public Class IvaTests
     ''' typed in the Open dialog; the form shows the document's total and the detail lines' totals.</summary>
     <Fact>
     Public Sub LaFatturaElettronicaImportataMostraTotaleERighe()
-        Dim xml = Path.Combine(Path.GetTempPath(), Ditta.Db & ".xml")
+        Dim xml = Path.Combine(Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Ditta.Db)).FullName, "IT01234567890_FPR01.xml")
         File.WriteAllLines(xml, {"<?xml version=""1.0"" encoding=""UTF-8""?>", "<p:FatturaElettronica versione=""FPR12"">",
             "<FatturaElettronicaHeader>", "<CedentePrestatore>", "<DatiAnagrafici>", "<IdFiscaleIVA>", "<IdPaese>IT</IdPaese>",
             "<IdCodice>01234567890</IdCodice>", "</IdFiscaleIVA>", "<Anagrafica>", "<Denominazione>Fornitore Acqua</Denominazione>",
@@ -146,6 +146,8 @@ Public Class IvaTests
         Dati("INSERT INTO Valute (ID, Descrizione) VALUES (1001, @p0)", "Euro")
         Dim f = Azienda.Maschera("ImportaFE")
         Azienda.ModaliChiuse(Sub() f.Show())
+        ' The Open dialog starts in the invoice's folder rather than in whatever folder Mono remembers.
+        CType(f.GetType().GetField("_CommonDialog1Open", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), FileDialog).InitialDirectory = Path.GetDirectoryName(xml)
         Dim apri As New Timer With {.Interval = 1000}
         AddHandler apri.Tick, Sub()
                                   For Each d As Form In Application.OpenForms.Cast(Of Form).ToList()
