@@ -1,5 +1,3 @@
-Imports ADODB
-
 Partial Friend Class Gestione_BudgetReportAndSALExtra
 	Inherits System.Windows.Forms.Form
 
