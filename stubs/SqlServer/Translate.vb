@@ -277,7 +277,7 @@ Partial Public Class Session
             ' Try to read operand (op operand)+ from i.
             Dim j = i
             Dim first As New List(Of Tok)
-            While j < units.Count AndAlso atom(j)
+            While j < units.Count AndAlso (atom(j) OrElse SignAfterProduct(units, j, first))
                 first.AddRange(units(j)) : j += 1
             End While
             Dim chain As New List(Of Tok)(first)
@@ -292,7 +292,7 @@ Partial Public Class Session
                     While m < units.Count AndAlso units(m).Count = 1 AndAlso (units(m)(0).IsOp("-") OrElse units(m)(0).IsOp("+")) AndAlso operand.Count = 0
                         operand.AddRange(units(m)) : m += 1
                     End While
-                    While m < units.Count AndAlso atom(m)
+                    While m < units.Count AndAlso (atom(m) OrElse SignAfterProduct(units, m, operand))
                         operand.AddRange(units(m)) : m += 1
                     End While
                     If operand.Count = 0 Then Exit While
@@ -314,6 +314,12 @@ Partial Public Class Session
             End If
         End While
         Return r
+    End Function
+
+    ''' A sign right after *, / or % (x * - 1) belongs to the factor that follows it.
+    Private Shared Function SignAfterProduct(units As List(Of List(Of Tok)), k As Integer, before As List(Of Tok)) As Boolean
+        Return before.Count > 0 AndAlso before.Last().Kind = TK.Op AndAlso {"*", "/", "%"}.Contains(before.Last().Text) AndAlso
+            units(k).Count = 1 AndAlso (units(k)(0).IsOp("-") OrElse units(k)(0).IsOp("+"))
     End Function
 
     Private Function Variable(k As Tok) As Tok
