@@ -1,3 +1,4 @@
+Imports System.Data
 Imports System.IO
 Imports System.Windows.Forms
 Imports Xunit
@@ -36,11 +37,12 @@ Public Class IvaTests
     ''' deductible and non-deductible VAT),
     ''' the company's name and VAT number, a supplier.</summary>
     Private Sub ImpostaIva()
-        For Each t In {"partitadoppia", "IvaSezionale", "IvaTrattamento", "IvaTipoTrattamento", "datiazienda", "contatti"}
+        For Each t In {"partitadoppia", "IvaSezionale", "IvaTrattamento", "IvaTipoTrattamento", "datiazienda", "contatti", "contatorepd"}
             Dati("DELETE FROM " & t)
         Next
         Dati("INSERT INTO IvaSezionale (id, idSede, descrizione, Liquidazione, Intra, UltimaDataAcquisti, UltimaDataAcquistiR, UltimaDataVendite, UltimaDataVenditeR, UltimoProgressivoAcquisti, UltimoProgressivoVendite, UltimaPaginaAcquisti, UltimaPaginaVendite) VALUES (1, 1, @p0, 1, 0, @p1, @p1, @p1, @p1, 0, 0, 0, 0)", "Acquisti", #12/31/2023#)
-        Dati("INSERT INTO IvaTrattamento (Sigla, Tipo, Descrizione) VALUES ('TF', 1, @p0)", "Totale fattura")
+        ' The program knows the invoice total as treatment 1 (I_Iva's C_traiva = 1).
+        Dati("SET IDENTITY_INSERT IvaTrattamento ON; INSERT INTO IvaTrattamento (IdAutoNumber, Sigla, Tipo, Descrizione) VALUES (1, 'TF', 1, @p0); SET IDENTITY_INSERT IvaTrattamento OFF", "Totale fattura")
         Dati("INSERT INTO IvaTrattamento (Sigla, Tipo, Aliquota, Descrizione, DetrazioneIva, QuotaDetrazione) VALUES ('22', 2, 22, @p0, 1, 100)", "Imponibile 22%")
         Dati("INSERT INTO IvaTrattamento (Sigla, Tipo, Aliquota, Descrizione, DetrazioneIva, QuotaDetrazione) VALUES ('IVA', 99, 22, @p0, 1, 100)", "Iva detraibile")
         Dati("INSERT INTO IvaTrattamento (Sigla, Tipo, Descrizione, DetrazioneIva, QuotaDetrazione) VALUES ('IPD', 97, @p0, 1, 0)", "Iva parz. detraibile")
@@ -167,6 +169,100 @@ Public Class IvaTests
         End Try
         Assert.Equal("122,00", Azienda.Controllo(Of TextBox)(f, "TFatt").Text)
         Assert.Equal("100,00", Azienda.Controllo(Of TextBox)(f, "TImpDett").Text)
+    End Sub
+
+    ''' <summary>What invoice entry needs besides ImpostaIva: the views the login makes (CreaTutte,
+    ''' as About runs it), the register's counters, a supplier (7) and a customer (8) whose registry
+    ''' types give their accounts, a cost and a revenue account, and the VAT accounts of purchases
+    ''' (row 1) and sales (row 2).</summary>
+    Private Sub ImpostaRegistrazione()
+        ImpostaIva()
+        Azienda.ModaliChiuse(Sub() Azienda.Chiama("CreaViewes_14", "CreaTutte"))
+        For Each t In {"Valute", "tipoanagrafica", "ivaTabellaContiUtili"}
+            Dati("DELETE FROM " & t)
+        Next
+        Dati("UPDATE IvaSezionale SET UltimaFatturaAcquisti = 0, UltimaFatturaVendite = 0")
+        Dati("INSERT INTO Valute (ID, Descrizione) VALUES (1001, @p0)", "Euro")
+        Dati("DELETE FROM conti WHERE IdConto BETWEEN 400 AND 699")
+        Dim conto = Sub(id As Integer, nome As String, report As String, mastro As Integer) Dati("INSERT INTO conti (IdConto, NomeConto, ContoReport, IdProgetto, IdMastro) VALUES (@p0, @p1, @p2, 10000001, @p3)", id, nome, report, mastro)
+        conto(400, "Fornitori", "D.7.1", 3)
+        conto(410, "Clienti", "C.II.1", 2)
+        conto(500, "Acquisti", "B.7.1", 4)
+        conto(510, "Vendite", "A.1.1", 5)
+        conto(600, "Iva a credito", "C.II.5", 2)
+        conto(610, "Iva a debito", "D.12.1", 3)
+        Dati("INSERT INTO tipoanagrafica (IdTipoAnagrafica, TipoAnagrafe, IDConto) VALUES (3, @p0, 400), (4, @p1, 410)", "Fornitori", "Clienti")
+        Dati("UPDATE contatti SET IdTipoAnagrafica = 3 WHERE IdContatto = 7")
+        Dati("INSERT INTO contatti (IdContatto, NomeSocietà, IdTipoAnagrafica) VALUES (8, @p0, 4)", "Cliente Uno")
+        Dati("INSERT INTO ivaTabellaContiUtili (id, idconto, idconto1) VALUES (1, 600, 600), (2, 610, 610)")
+    End Sub
+
+    ''' <summary>Picks a combo's row by its value, as a click in its list does.</summary>
+    Private Shared Sub Scegli(f As Form, nome As String, valore As Integer)
+        Dim c = Azienda.Controllo(Of ComboBox)(f, nome)
+        Azienda.ModaliChiuse(Sub() Azienda.Evento(c, "OnEnter", EventArgs.Empty))
+        c.SelectedIndex = Enumerable.Range(0, c.Items.Count).First(Function(k) CInt(CType(c.Items(k), DataRowView)(c.ValueMember)) = valore)
+        Azienda.Evento(c, "OnSelectionChangeCommitted", EventArgs.Empty)
+    End Sub
+
+    ''' <summary>Types invoice F-15 of today into I_Iva, opened from the VAT menu, as the user
+    ''' does: type, register 1, dates, contact, number, then each line: treatment, the account when
+    ''' the treatment gives none, currency, amount (Enter with 0 on Eurodepositi moves to
+    ''' Europrelievi) and Enter. The line that balances the invoice asks to save it; Yes.</summary>
+    Private Sub Registra(tipo As String, contatto As Integer, ParamArray righe()() As Object)
+        Azienda.ModaliChiuse(Sub() Azienda.Chiama("TreatForms", "LoadForm", "Avvio_Iva", True))
+        Azienda.ModaliChiuse(Sub() Azienda.Controllo(Of Button)(Azienda.Maschera("Avvio_Iva"), "Command1").PerformClick())
+        Dim f = Azienda.Maschera("I_Iva")
+        Dim tipi = Azienda.Controllo(Of ComboBox)(f, "Combo4")
+        tipi.SelectedItem = tipo
+        Azienda.ModaliChiuse(Sub() Azienda.Evento(tipi, "OnLeave", EventArgs.Empty))
+        Scegli(f, "DCSezionale", 1)
+        ' Today: the first entry of a company closes its journal at the end of the year before last.
+        Dim oggi = Today.ToString("dd/MM/yyyy")
+        Azienda.Controllo(Of TextBox)(f, "Data").Text = oggi
+        Azienda.Controllo(Of TextBox)(f, "Data_report").Text = oggi
+        Scegli(f, "DataCombo2", contatto)
+        Azienda.Controllo(Of TextBox)(f, "DataFattura").Text = oggi
+        Azienda.Controllo(Of TextBox)(f, "NumeroFattura").Text = "F-15"
+        Dim invio = Sub(campo As String, importo As String)
+                        Dim box = Azienda.Controllo(Of TextBox)(f, campo)
+                        box.Text = importo
+                        Azienda.ModaliChiuse(Sub() Azienda.Evento(box, "OnKeyPress", New KeyPressEventArgs(ChrW(13))), DialogResult.Yes)
+                    End Sub
+        For Each riga In righe
+            Scegli(f, "DCIvaTrattamento", CInt(riga(0)))
+            Azienda.ModaliChiuse(Sub() Azienda.Evento(Azienda.Controllo(Of ComboBox)(f, "DCBItem"), "OnEnter", EventArgs.Empty))
+            If riga(1) IsNot Nothing Then Scegli(f, "DCBItem", CInt(riga(1)))
+            Azienda.Controllo(Of TextBox)(f, "DescrizioneRiga").Text = "Fattura F-15"
+            Scegli(f, "DataCombo3", 1001)
+            If CStr(riga(2)) = "Europrelievi" Then invio("Eurodepositi", "0")
+            invio(CStr(riga(2)), CStr(riga(3)))
+        Next
+    End Sub
+
+    Private Function Registrate() As String()
+        Return Azienda.Sql(Ditta.Db, "SELECT IdConto, IdContatto, TipoIva, NumeroFattura, NumeroFatturaAcquisto, EuroDepositi, EuroPrelievi FROM partitadoppia ORDER BY IdConto").Rows.Cast(Of DataRow).Select(Function(r) String.Join(" ", r.ItemArray.Select(Function(o) CStr(If(IsDBNull(o), "-", o))))).ToArray()
+    End Function
+
+    ''' <summary>A purchase: the supplier's account (from its registry type) in credit for the
+    ''' total, the cost and the deductible VAT (purchase VAT account) in debit; the register gives
+    ''' it its number 1.</summary>
+    <Fact>
+    Public Sub LaFatturaDAcquistoInseritaVaInPartitaDoppiaColNumeroDelRegistro()
+        ImpostaRegistrazione()
+        Registra("A", 7, {TrTotale, Nothing, "Europrelievi", "122"}, {TrImponibile, 500, "Eurodepositi", "100"}, {TrIva, Nothing, "Eurodepositi", "22"})
+        Assert.Equal({"400 7 A 1 F-15 0,00 122,00", "500 - A 1 F-15 100,00 0,00", "600 0 A 1 F-15 22,00 0,00"}, Registrate())
+        Assert.Equal(1, CInt(Azienda.Sql(Ditta.Db, "SELECT UltimaFatturaAcquisti FROM IvaSezionale").Rows(0)(0)))
+    End Sub
+
+    ''' <summary>A sale: the customer in debit, the revenue and the VAT due (sales VAT account) in
+    ''' credit; the sales counter numbers it, and the number is also the document's.</summary>
+    <Fact>
+    Public Sub LaFatturaDiVenditaInseritaVaInPartitaDoppiaColNumeroDelRegistro()
+        ImpostaRegistrazione()
+        Registra("V", 8, {TrTotale, Nothing, "Eurodepositi", "244"}, {TrImponibile, 510, "Europrelievi", "200"}, {TrIva, Nothing, "Europrelievi", "44"})
+        Assert.Equal({"410 8 V 1 1 244,00 0,00", "510 - V 1 1 0,00 200,00", "610 0 V 1 1 0,00 44,00"}, Registrate())
+        Assert.Equal(1, CInt(Azienda.Sql(Ditta.Db, "SELECT UltimaFatturaVendite FROM IvaSezionale").Rows(0)(0)))
     End Sub
 
     Private Shared Iterator Function AllControls(c As Control) As IEnumerable(Of Control)
