@@ -205,7 +205,7 @@ Public Class IvaTests
         Azienda.Evento(c, "OnSelectionChangeCommitted", EventArgs.Empty)
     End Sub
 
-    ''' <summary>Types invoice F-15 of today into I_Iva, opened from the VAT menu, as the user
+    ''' <summary>Types invoice F-15 of 15/03/2024 into I_Iva, opened from the VAT menu, as the user
     ''' does: type, register 1, dates, contact, number, then each line: treatment, the account when
     ''' the treatment gives none, currency, amount (Enter with 0 on Eurodepositi moves to
     ''' Europrelievi) and Enter. The line that balances the invoice asks to save it; Yes.</summary>
@@ -217,12 +217,11 @@ Public Class IvaTests
         tipi.SelectedItem = tipo
         Azienda.ModaliChiuse(Sub() Azienda.Evento(tipi, "OnLeave", EventArgs.Empty))
         Scegli(f, "DCSezionale", 1)
-        ' Today: the first entry of a company closes its journal at the end of the year before last.
-        Dim oggi = Today.ToString("dd/MM/yyyy")
-        Azienda.Controllo(Of TextBox)(f, "Data").Text = oggi
-        Azienda.Controllo(Of TextBox)(f, "Data_report").Text = oggi
+        Dim giorno = "15/03/2024"
+        Azienda.Controllo(Of TextBox)(f, "Data").Text = giorno
+        Azienda.Controllo(Of TextBox)(f, "Data_report").Text = giorno
         Scegli(f, "DataCombo2", contatto)
-        Azienda.Controllo(Of TextBox)(f, "DataFattura").Text = oggi
+        Azienda.Controllo(Of TextBox)(f, "DataFattura").Text = giorno
         Azienda.Controllo(Of TextBox)(f, "NumeroFattura").Text = "F-15"
         Dim invio = Sub(campo As String, importo As String)
                         Dim box = Azienda.Controllo(Of TextBox)(f, campo)
