@@ -33,16 +33,18 @@ build() {
 }
 
 # Without a desktop the programs get a virtual screen with a window manager (Mono raises a form's
-# Activated only when a window manager gives it the focus).
+# Activated only when a window manager gives it the focus). The test run looks for it before each
+# test project and starts it again when it has stopped.
 display() {
-    [ -n "$DISPLAY" ] && return 0
+    [ -n "$DISPLAY" ] && [ -z "$XVFB_UP" ] && return 0
     export DISPLAY=:${SUITE_DISPLAY:-77}
-    if [ ! -S "/tmp/.X11-unix/X${DISPLAY#:}" ]; then
-        (Xvfb "$DISPLAY" -screen 0 1280x1024x24 -nolisten tcp > "$RUN/xvfb.log" 2>&1 &)
-        for i in $(seq 1 50); do [ -S "/tmp/.X11-unix/X${DISPLAY#:}" ] && break; sleep 0.1; done
-        (openbox > "$RUN/openbox.log" 2>&1 &)
-        sleep 1
-    fi
+    xdpyinfo > /dev/null 2>&1 && XVFB_UP=1 && return 0
+    [ -z "$XVFB_UP" ] || echo "the virtual screen $DISPLAY had stopped (see $RUN/xvfb.log): it starts again" >&2
+    XVFB_UP=1
+    (Xvfb "$DISPLAY" -screen 0 1280x1024x24 -nolisten tcp -noreset >> "$RUN/xvfb.log" 2>&1 &)
+    for i in $(seq 1 50); do xdpyinfo > /dev/null 2>&1 && break; sleep 0.1; done
+    (openbox > "$RUN/openbox.log" 2>&1 &)
+    sleep 1
 }
 
 # A working folder holding C:/coge as the programs' Windows paths expect it. Mono turns the
@@ -116,6 +118,24 @@ program() {
     echo "$exe"
 }
 
+# One test project against a fresh SQL Server stand-in and working folder.
+test_project() {
+    local dll=$1 w rc=0
+    w=$RUN/tests/$(basename "$dll" .dll)
+    rm -rf "$w"; layout "$w"
+    server "$w" "$w/sqldata" || return 1
+    # The runner works in the test's own folder: C: there is the working folder's.
+    ln -sfn "$w/C:" "$(dirname "$dll")/C:"
+    # The runner makes no app domain (Mono's unloading of one can hang it after the last test):
+    # a copy of it runs from the test's folder with the test's config, and a hung run stops
+    # at the time limit.
+    cp -n "$(dirname "$XUNIT")"/xunit.* "$(dirname "$dll")/"
+    cp "$dll.config" "$(dirname "$dll")/xunit.console.exe.config" 2>/dev/null || true
+    (cd "$w" && timeout -k 30 600 mono "$(dirname "$dll")/xunit.console.exe" "$dll" -parallel none -noshadow -appdomains denied) || rc=$?
+    kill "$SERVER_PID"; wait "$SERVER_PID" 2>/dev/null || true
+    return $rc
+}
+
 case "$1" in
 build) build ;;
 server)
@@ -134,24 +154,23 @@ start)
     ;;
 test)
     build
+    # A crash in native code ends the process at once (Mono's crash report can hang it).
+    export MONO_DEBUG=no-gdb-backtrace
     if port_open; then echo "port $PORT is in use: stop that SQL Server stand-in first" >&2; exit 1; fi
-    display
     status=0
     for proj in $(grep -o 'tests\\[^"]*\.Tests\.[a-z]*proj' "$ROOT/Suite.sln" | tr '\\' /); do
         dll=$ROOT/$(dirname "$proj")/bin/Debug/$(basename "${proj%.*}").dll
         [ $# -le 1 ] || [[ " ${*:2} " == *" $(basename "$dll" .dll) "* ]] || continue
-        w=$RUN/tests/$(basename "$dll" .dll)
-        rm -rf "$w"; layout "$w"
-        server "$w" "$w/sqldata"
-        # The runner works in the test's own folder: C: there is the working folder's.
-        ln -sfn "$w/C:" "$(dirname "$dll")/C:"
-        # The runner makes no app domain (Mono's unloading of one can hang it after the last test):
-        # a copy of it runs from the test's folder with the test's config, and a hung run stops
-        # at the time limit.
-        cp -n "$(dirname "$XUNIT")"/xunit.* "$(dirname "$dll")/"
-        cp "$dll.config" "$(dirname "$dll")/xunit.console.exe.config" 2>/dev/null || true
-        (cd "$w" && timeout -k 30 600 mono "$(dirname "$dll")/xunit.console.exe" "$dll" -parallel none -noshadow -appdomains denied) || status=1
-        kill "$SERVER_PID"; wait "$SERVER_PID" 2>/dev/null || true
+        display
+        test_project "$dll" && continue
+        rc=$?
+        # libgdiplus now and then frees a font twice when a finalizer deletes it while a form draws
+        # (SIGABRT in GdipDeleteFont): a project whose run a signal ended runs once more.
+        case $rc in
+        134|139) echo "$(basename "$dll" .dll): the runner ended on a signal ($rc): it runs once more" >&2
+                 test_project "$dll" || status=1 ;;
+        *) status=1 ;;
+        esac
     done
     exit $status
     ;;
