@@ -61,6 +61,7 @@ layout() {
     printf '%s' "$SERVER" > "$c/NomeServer.txt"
     printf '%s' "$SERVER" > "$c/NomeServerLocal.txt"
     cp -n "$ROOT"/007_ValmeRio/Files/* "$c/Files/"
+    cp -n "$ROOT"/007_ValmeRio/Files/npw_locale_sql.mdb "$c/cogedati/"
 }
 
 port_open() { (exec 3<>"/dev/tcp/127.0.0.1/$PORT") 2>/dev/null; }
