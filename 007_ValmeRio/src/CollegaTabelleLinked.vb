@@ -33,7 +33,7 @@ Module CollegaTabelleLinked
         ' From here any error jumps to ERRORE, whose Resume Next carries on at the next statement,
         ' so a failure on one table never stops the loop and is never reported to the caller.
         On Error GoTo ERRORE
-        If IsNt(cat.Tables.Count) = True Then Exit Sub
+        If IsNt(cat.Tables.Count) = True Then FormRefreshLinks.Close() : Exit Sub
         cat.Tables.Refresh()
 
 
@@ -153,7 +153,7 @@ ERRORE:
 
         ApriDbSede.Stringa = "Npw_server"
         On Error GoTo ERRORE
-        If IsNt(cat.Tables.Count) = True Then Exit Sub
+        If IsNt(cat.Tables.Count) = True Then FormRefreshLinks.Close() : Exit Sub
         cat.Tables.Refresh()
 
         For Each tbl In cat.Tables
@@ -232,7 +232,7 @@ ERRORE:
 
         ApriDbSede.Stringa = "Npw_server"
         On Error GoTo ERRORE
-        If IsNt(cat.Tables.Count) = True Then Exit Sub
+        If IsNt(cat.Tables.Count) = True Then FormRefreshLinks.Close() : Exit Sub
         cat.Tables.Refresh()
 
         For Each tbl In cat.Tables
