@@ -34,7 +34,7 @@ Module variabili
     Public pathNAME As String
     Public ImportoConVirgola As String
     Public C_Stringa_sql As String
-    Public NomeFolderTemp As String
+    Public NomeFolderTemp As String = "C:\Coge\Files"
     Public NomeFolderHq As String
     Public verofalso As Boolean
     Public Passo_attuale As Double
