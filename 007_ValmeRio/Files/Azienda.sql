@@ -6964,3 +6964,122 @@ INSERT INTO PrevisionaleCF (IdOrdine, IT, EN) VALUES (4, N'Oneri cash', N'Expend
 GO
 INSERT INTO PrevisionaleCF (IdOrdine, IT, EN) VALUES (5, N'Altri Pagamenti cash', N'Payables Cash')
 GO
+-- A new company's settings rows: the forms only edit these rows, and the jobs read them by these
+-- ids. Descriptions as the code gives them (Dialog's Italian texts; DatiGenerali 9 and 15 as
+-- F_UsaPrevisionali and F_UsaCaEconomico make them, the others as 008's AggiornaDatiGenerali
+-- does), accounts empty. Sp_CreaTabelle doesn't make them: the archives and branch databases it
+-- builds copy them from the open company.
+INSERT INTO TabellaContiUtiliTransfersHq (id, Description) VALUES
+ (1, N'F.di assegnati ai progetti'),
+ (2, N'F.di ai progetti - Fondi ricevuti'),
+ (3, N'Crediti per rendiconti presentati Quote Donor'),
+ (4, N'Proventi Contributo Donor'),
+ (5, N'Progetti - Crediti Ong per oneri anticipati'),
+ (6, N'Progetti - Debiti V/Ong per oneri anticipati'),
+ (7, N'F.di ai progetti - prestito a progetti'),
+ (8, N'Crediti per rendiconti presentati Quote ONG'),
+ (9, N'Crediti per rendiconti presentati Quote di Terzi'),
+ (10, N'Chiusura C/Transitorio (Economico)'),
+ (11, N'Compensazione Fondi Tra Progetti'),
+ (12, N'Proventi per apporto ONG'),
+ (13, N'Proventi per apporto Altri Partners'),
+ (14, N'Anticipi al Personale Italia'),
+ (15, N'Proventi per apporto ONG - Valorizzati'),
+ (16, N'Fondi per Progetti - Apporto C/Parte'),
+ (17, N'Proventi Apporto C/Parte'),
+ (18, N'Proventi per progetti realizzati'),
+ (19, N'Proventi per progetti realizzati e chiusi'),
+ (20, N'Recupero spese dai progetti'),
+ (21, N'Debiti V/ Donor - Tranche ricevute'),
+ (22, N'Anticipazioni ai progetti'),
+ (23, N'Fondi per Progetti - Apporto Donor'),
+ (24, N'Fondi per Progetti - Apporto ONG'),
+ (25, N'Fondi per Progetti - Apporto Altri Partners'),
+ (26, N'Fondi per Progetti - Apporto da Privati'),
+ (27, N'Anticipi agli espatriati'),
+ (28, N'F.di ai progetti - Invio da loco a sede'),
+ (29, N'F.di ai progetti - Ricezione in sede da loco'),
+ (30, N'Fondi Progetti Propri- Debiti v/Beneficiari'),
+ (31, N'Fondi Progetti Propri- Crediti per perdite Sad'),
+ (32, N'F.di ai progetti - Invio da loco a loco'),
+ (33, N'Debiti V/ Donor - C/app.Incassi Donor Italia (A)'),
+ (34, N'Debiti V/ Donor - C/app.Incassi Donor        (D)'),
+ (35, N'Debiti V/ Donor - C/app.Incassi Donor Loco   (A)'),
+ (36, NULL)
+GO
+INSERT INTO TabellaContiUtili (ID, Description) VALUES
+ (1, N'Apertura Conti patriminiali'),
+ (2, N'Chiusura Conti Economici'),
+ (3, N'Utile Esercizio (Conto Economico)'),
+ (4, N'Utile Esercizio (Conto Patrimoniale)'),
+ (5, N'Chiusura Conti Patrimoniali'),
+ (6, N'Apertura Magazzino (Conto Economico)'),
+ (7, N'Crediti per progetti realizzati (Patrimoniale)'),
+ (8, N'Conto Libero'),
+ (9, N'Conto Libero'),
+ (10, N'Conto Libero'),
+ (11, N'Conto Libero'),
+ (12, N'Conto Libero'),
+ (13, N'Conto Libero'),
+ (14, N'Conto Libero'),
+ (15, N'Conto Libero'),
+ (16, N'Conto transitorio'),
+ (17, N'Arrotondamento'),
+ (18, N'Differenza Cambio Attiva Italia'),
+ (19, N'Differenza Cambio Passiva Italia'),
+ (20, N'Oneri non rendicontabili'),
+ (21, N'Interessi Passivi Mutui '),
+ (22, N'Conto Libero'),
+ (23, N'Conto Libero'),
+ (24, N'Conto Libero'),
+ (25, N'Interessi Passivi C/C'),
+ (26, N'Fondo Rischi perdite su Cambi'),
+ (27, N'Differenze Cambi Non Realizzate '),
+ (28, N'Differenza Cambio Passiva Loco'),
+ (29, N'Differenza Cambio Attiva Loco'),
+ (30, N'Debiti V/erario Ritenute Fiscali'),
+ (31, N'Donazioni Ricevute C/Economico'),
+ (32, N'Quote Ong Donazioni SAD'),
+ (33, N'I.R.A.P. C/Economico'),
+ (34, N'I.R.A.P. C/Patrimoniale'),
+ (35, N'Ritenute Fiscali in loco')
+GO
+INSERT INTO TabellaContiUtiliContributi (id, Description) VALUES
+ (1, N'CdO Attivo: progetto da realizzare'),
+ (2, N'CdO Passivo: Contributo Donor'),
+ (3, N'CdO Passivo: Contributo Ong'),
+ (4, N'CdO Passivo: Contributo Partners')
+GO
+INSERT INTO tipoanagrafica (IdTipoAnagrafica, TipoAnagrafe) VALUES
+ (1, N'CL-Debitori'),
+ (2, N'SL-Fornitore Loco'),
+ (3, N'SC-Consulente'),
+ (4, N'SD-Dipendente'),
+ (5, N'PS-Collaboratore'),
+ (6, N'DI-Donor Italia'),
+ (7, N'LS-Local Staff'),
+ (8, N'DP-Donatore Privato'),
+ (9, N'CI-Debitori Italia'),
+ (10, N'SI-Fornitori Italia'),
+ (11, N'SO-Soci'),
+ (12, N'VO-Volontario'),
+ (13, N'BE-xxxxx'),
+ (17, N'ST-Sostenitori'),
+ (18, N'SP-Sponsor'),
+ (19, N'ES-Personale Espatriato'),
+ (20, N'DL-Donor In Loco'),
+ (21, N'CH-Clienti')
+GO
+INSERT INTO IvaTabellaContiUtili (ID) VALUES (1), (2), (4)
+GO
+SET IDENTITY_INSERT DatiGenerali ON;
+INSERT INTO DatiGenerali (ID, Descrizione, Contatore) VALUES
+ (6, N'Mastro Conto Sottoconto', 0),
+ (7, N'Inserimento Automatico Scadenziari', -1),
+ (8, N'Gestione Note di Debito', 0),
+ (9, N'Usa Previsionali', 0),
+ (10, N'Riapertura Oneri progetto', 0),
+ (15, N'Usa C/Transitorio Economico', 0);
+SET IDENTITY_INSERT DatiGenerali OFF
+GO
+-- End of the new company's settings rows.

@@ -256,6 +256,11 @@ Partial Module ModUpdateDb
             Call F_EseguoSP("AggiornaTabellaContiSpesoSede")
         End If
 
+        If Not F_EseguitaSP("CreaTabDataChiusuraBilancio") Then
+            Call F_EseguoSP("CreaTabDataChiusuraBilancio")
+            CreaTabDataChiusuraBilancio()
+        End If
+
 
     End Sub
 

@@ -110,5 +110,20 @@ Errore:
         sql = "UPDATE TabellaContiSpesoSede SET Sel = 1"
         cn.Execute(sql)
     End Sub
+    ''' <summary>
+    ''' Creates BilancioDataInChiusura, the closing date F_DataChiusuraEsercizio reads, and adds the
+    ''' A_DataBilancio permission, as 002's start does.
+    ''' </summary>
+    Private Sub CreaTabDataChiusuraBilancio()
+        On Error Resume Next
+        sql = " CREATE TABLE  BilancioDataInChiusura ("
+        ' Id defaults to 1, so a row inserted without Id gets 1.
+        sql = sql & vbCrLf & " Id Int NOT NULL Default 1"
+        sql = sql & vbCrLf & " , DataFine smalldatetime NULL"
+        sql = sql & vbCrLf & " )"
+        cn.Execute(sql)
+        sql = " ALTER TABLE AbilitazioneAccessi ADD A_DataBilancio Bit Not Null Default (0)"
+        cn.Execute(sql)
+    End Sub
 
 End Module
