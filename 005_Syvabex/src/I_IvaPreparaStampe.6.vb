@@ -183,8 +183,9 @@ ERR_ElaboraDate:
             End If
 
             If Not IsNt(Data_definitiva) Then
-                ' Here quarterly is coded 3. In ivasezionale, monthly is coded 1.
-                If rrcd0.Fields("Liquidazione").Value = 3 Then 'Trimestrale
+                ' Here quarterly is coded 3. In ivasezionale, monthly is coded 1. An empty value
+                ' (the counter row that the first posting makes has none) is monthly.
+                If Not IsNt(rrcd0.Fields("Liquidazione").Value) AndAlso rrcd0.Fields("Liquidazione").Value = 3 Then 'Trimestrale
                     ' The quarter number comes out as the month of the derived date. For 31/03,
                     ' (3+3)/3+1 = 3, and day 0 gives February, so quarter 2. For 31/12 the result
                     ' is 6, giving May (5), which wraps to quarter 1 of the next year.
