@@ -266,7 +266,8 @@ Partial Public Class Session
                     If prev = "WITH" Then Continue For
                     If prev = "DELETE" OrElse prev = "UPDATE" Then Continue For
                 Case "INSERT", "UPDATE", "DELETE"
-                    If prev = "ON" OrElse prev = "," OrElse prev = "FOR" OrElse prev = "BULK" Then Continue For
+                    ' SET option ON ends before the INSERT that follows it.
+                    If prev = "ON" AndAlso first <> "SET" OrElse prev = "," OrElse prev = "FOR" OrElse prev = "BULK" Then Continue For
                 Case "DROP"
                     If first = "ALTER" Then Continue For
                 Case "ALTER"

@@ -67,7 +67,7 @@ Public Module Funcs
         Return ToDate(v, 0)
     End Function
 
-    ''' A value as a datetime: text read in the order its style gives (default month-day-year or ISO year first), a number as days from 1900-01-01.
+    ''' A value as a datetime: text read in the order its style gives (by default the session's DATEFORMAT, or ISO year first), a number as days from 1900-01-01.
     Public Function ToDate(v As Object, style As Integer) As Date
         If TypeOf v Is Date Then Return CDate(v)
         If IsNumber(v) Then Return New Date(1900, 1, 1).AddDays(ToDouble(v))
@@ -102,14 +102,10 @@ Public Module Funcs
         ElseIf parts(0).Length = 4 Then
             y = CInt(Val(parts(0))) : m = CInt(Val(parts(1))) : d = CInt(Val(parts(2)))
         Else
-            Select Case style
-                Case 103, 104, 105, 3, 4, 5
-                    d = CInt(Val(parts(0))) : m = CInt(Val(parts(1)))
-                Case Else
-                    m = CInt(Val(parts(0))) : d = CInt(Val(parts(1)))
-            End Select
-            y = CInt(Val(parts(2)))
-            If parts(2).Length <= 2 Then y += If(y < 50, 2000, 1900)
+            ' The default style reads the parts in the session's DATEFORMAT order (dmy, as an Italian login's).
+            Dim order = If(style = 0, If(Session.Current IsNot Nothing, Session.Current.DateFormat, "dmy"), If({103, 104, 105, 3, 4, 5}.Contains(style), "dmy", "mdy"))
+            d = CInt(Val(parts(order.IndexOf("d"c)))) : m = CInt(Val(parts(order.IndexOf("m"c)))) : y = CInt(Val(parts(order.IndexOf("y"c))))
+            If parts(order.IndexOf("y"c)).Length <= 2 Then y += If(y < 50, 2000, 1900)
         End If
         If y < 1 OrElse y > 9999 OrElse m < 1 OrElse m > 12 OrElse d < 1 OrElse d > Date.DaysInMonth(y, m) Then Return False
         result = New Date(y, m, d)

@@ -4,6 +4,8 @@ Imports System.Text
 
 Partial Public Class Session
     Private fmtOnly As Boolean
+    ''' The order of a date's day, month and year in text (SET DATEFORMAT): day first, as for an Italian login.
+    Public DateFormat As String = "dmy"
     Private ReadOnly varTypes As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
 
     Private Sub RunSimple(t As List(Of Tok))
@@ -118,6 +120,9 @@ Partial Public Class Session
             Dim it = items(n)
             If it.Count > 2 AndAlso (it(0).Kind = TK.Name OrElse (it(0).Kind = TK.Word AndAlso Not Breakers.Contains(it(0).Text))) AndAlso it(1).IsOp("=") Then
                 rebuilt.AddRange(it.Skip(2)) : rebuilt.Add(New Tok(TK.Word, "AS")) : rebuilt.Add(New Tok(TK.Name, it(0).Text))
+            ElseIf it.Count Mod 2 = 1 AndAlso it.Where(Function(x, p) If(p Mod 2 = 0, x.IsName AndAlso Not (x.Kind = TK.Word AndAlso Breakers.Contains(x.Text)), x.IsOp("."))).Count() = it.Count AndAlso Lexer.FindTop(t, start, "FOR") < 0 Then
+                ' A column is named as the list writes it (t.euroDepositi gives euroDepositi), and ORDER BY finds it by that name first.
+                rebuilt.AddRange(it) : rebuilt.Add(New Tok(TK.Word, "AS")) : rebuilt.Add(New Tok(TK.Name, it.Last().Text))
             Else
                 rebuilt.AddRange(it)
             End If
@@ -380,8 +385,11 @@ Partial Public Class Session
         Dim table = TableName(targetToks)
         Dim sql As New StringBuilder("UPDATE ")
         If fromAt < 0 Then
+            Dim rows As String = Nothing
+            table = ViewBase(table, rows)
             sql.Append(table & " SET " & Lexer.Join(Expr(sets)))
-            If where.Count > 0 Then sql.Append(" WHERE " & Lexer.Join(Expr(where)))
+            If where.Count > 0 Then sql.Append(" WHERE (" & Lexer.Join(Expr(where)) & ")")
+            If rows IsNot Nothing Then sql.Append(If(where.Count > 0, " AND ", " WHERE ") & "rowid IN (" & rows & ")")
         Else
             Dim items = ParseFrom(t.GetRange(fromAt + 1, If(whereAt >= 0, whereAt, t.Count) - fromAt - 1))
             Dim idx = FindTarget(items, LastName(targetToks))
@@ -404,6 +412,31 @@ Partial Public Class Session
         If fmtOnly Then Return
         SendCount(NonQuery(sql.ToString()))
     End Sub
+
+    ''' An UPDATE of a view without GROUP BY, DISTINCT or UNION changes its first table, as SQL Server does:
+    ''' returns that table and, in rows, the query of its rows the view shows; a table comes back as it is.
+    Private Function ViewBase(table As String, ByRef rows As String) As String
+        Dim schema = "", name = ""
+        SplitQualified(table, schema, name)
+        If table.StartsWith("[#") Then Return table
+        Dim def = Query("SELECT sql FROM " & schema & ".sqlite_master WHERE type = 'view' AND name = '" & name.Replace("'", "''") & "' COLLATE NOCASE")
+        If def.Rows.Count = 0 Then Return table
+        Dim v = Lexer.Tokenize(CStr(def.Rows(0)(0)))
+        Dim sel = Lexer.FindTop(v, 0, "SELECT")
+        Dim f = Lexer.FindTop(v, sel, "FROM")
+        If f < 0 OrElse Not v(f + 1).IsName OrElse Lexer.FindTop(v, sel, "GROUP", "DISTINCT", "UNION") >= 0 Then Return table
+        Dim e = f + 2
+        While e + 1 < v.Count AndAlso v(e).IsOp(".")
+            e += 2
+        End While
+        Dim base = Lexer.Join(v.GetRange(f + 1, e - f - 1))
+        If e - f = 2 AndAlso schema <> "main" Then base = schema & "." & base
+        Dim ref = v(e - 1).Sql()
+        If e < v.Count AndAlso v(e).Is_("AS") Then e += 1
+        If e < v.Count AndAlso v(e).IsName AndAlso Not (v(e).Kind = TK.Word AndAlso Breakers.Contains(v(e).Text)) Then ref = v(e).Sql()
+        rows = "SELECT " & ref & ".rowid " & Lexer.Join(v.Skip(f))
+        Return base
+    End Function
 
     Private Sub RunDelete(t As List(Of Tok))
         Dim i = 1
@@ -447,6 +480,8 @@ Partial Public Class Session
         Select Case t(1).Up
             Case "NOCOUNT" : noCount = t(2).Is_("ON")
             Case "FMTONLY" : fmtOnly = t(2).Is_("ON")
+            Case "DATEFORMAT" : If t(2).Text.Length = 3 Then DateFormat = t(2).Text.ToLowerInvariant()
+            Case "LANGUAGE" : DateFormat = If({"english", "us_english"}.Contains(t(2).Text.ToLowerInvariant()), "mdy", "dmy")
             Case "IDENTITY_INSERT"
                 Dim name = TableName(t.GetRange(2, t.Count - 3))
                 Query("SELECT 1 FROM " & name & " LIMIT 0")

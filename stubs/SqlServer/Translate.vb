@@ -137,7 +137,14 @@ Partial Public Class Session
             Dim isAtom = True
             If k.IsOp("(") Then
                 Dim j = Lexer.Close(t, i)
-                u.Add(k) : u.AddRange(Expr(t.GetRange(i + 1, j - i - 1))) : u.Add(t(j))
+                Dim a = i + 1, b = j - 1
+                ' EXISTS ((SELECT ...)): SQLite takes one pair of parentheses around the subquery.
+                If units.Count > 0 AndAlso units.Last().Count = 1 AndAlso units.Last()(0).Is_("EXISTS") Then
+                    While b > a AndAlso t(a).IsOp("(") AndAlso Lexer.Close(t, a) = b
+                        a += 1 : b -= 1
+                    End While
+                End If
+                u.Add(k) : u.AddRange(Expr(t.GetRange(a, b - a + 1))) : u.Add(t(j))
                 i = j + 1
             ElseIf k.Is_("CASE") Then
                 Dim j = i + 1, d = 0, c = 1
