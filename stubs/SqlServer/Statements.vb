@@ -234,7 +234,7 @@ Partial Public Class Session
             cols = "(" & String.Join(", ", Lexer.SplitCommas(t.GetRange(e + 1, c - e - 1)).Select(Function(x) x.Last().Sql())) & ")"
             e = c + 1
         End If
-        If cols = "" Then cols = ColumnsWithoutIdentity(table)
+        If cols = "" AndAlso Not (e < t.Count AndAlso t(e).Is_("DEFAULT")) Then cols = ColumnsWithoutIdentity(table)
         If e < t.Count AndAlso t(e).Is_("EXEC", "EXECUTE") Then
             Dim saved = captured
             captured = New List(Of ResultSet)

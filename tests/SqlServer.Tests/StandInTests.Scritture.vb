@@ -65,4 +65,15 @@ Partial Public Class StandInTests
             Assert.Equal({New Object() {11, 10.0}, New Object() {12, 6.0}}, Rows(d, "SELECT Id, CAST(Euro AS float) FROM Mov ORDER BY Id").ToArray())
         End Using
     End Sub
+
+    ''' <summary>INSERT ... DEFAULT VALUES, as ADODB's AddNew sends it when no field was set, makes a row of defaults.</summary>
+    <Fact>
+    Public Sub ARowOfDefaultValuesIsInserted()
+        Dim name As String = Nothing
+        Using c = NewDb(name)
+            Exec(c, "CREATE TABLE Buste (Id int IDENTITY(1,1) PRIMARY KEY, Netto money NULL DEFAULT (0), Nota nvarchar(5) NULL)")
+            Assert.Equal(1, Exec(c, "INSERT INTO Buste DEFAULT VALUES"))
+            Assert.Equal({New Object() {1, 0.0, DBNull.Value}}, Rows(c, "SELECT Id, CAST(Netto AS float), Nota FROM Buste").ToArray())
+        End Using
+    End Sub
 End Class
