@@ -3,7 +3,7 @@ Imports System.Math
 Partial Module TreatForms
     Public L_Form() As String
     Public I_load As Double
-    Public Sub LoadForm(ByRef NomeForm As String, ByRef SiNo As Boolean)
+    Public Sub LoadForm(ByRef NomeForm As String, Optional ByRef SiNo As Boolean = True)
         If SiNo = False Then
         Else
             I_load = I_load + 1
