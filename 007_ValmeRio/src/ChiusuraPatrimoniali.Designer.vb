@@ -58,7 +58,7 @@ Partial Class ChiusuraPatrimoniali
         Me.DCSede.SetBounds(454, 10, 200, 21)
         Me.Controls.Add(Me.DCSede)
         Me.DcProgettoL.Name = "DcProgettoL"
-        Me.DcProgettoL.SetBounds(168, 37, 200, 21)
+        Me.DcProgettoL.SetBounds(454, 217, 200, 21)
         Me.Controls.Add(Me.DcProgettoL)
         Me.ComboLingua.Name = "ComboLingua"
         Me.ComboLingua.SetBounds(376, 37, 200, 21)
@@ -135,7 +135,7 @@ Partial Class ChiusuraPatrimoniali
         Me.ProgressBar1.SetBounds(10, 270, 980, 16)
         Me.Controls.Add(Me.ProgressBar1)
         Me.DataCombo2.Name = "DataCombo2"
-        Me.DataCombo2.SetBounds(296, 217, 200, 21)
+        Me.DataCombo2.SetBounds(168, 37, 200, 21)
         Me.Controls.Add(Me.DataCombo2)
         Me.DataGrid1.Name = "DataGrid1"
         Me.DataGrid1.SetBounds(10, 292, 980, 200)
@@ -150,37 +150,37 @@ Partial Class ChiusuraPatrimoniali
         Me.DataGrid2.ReadOnly = True
         Me.Controls.Add(Me.DataGrid2)
         Me.Label6.Name = "Label6"
-        Me.Label6.SetBounds(504, 217, 150, 20)
+        Me.Label6.SetBounds(662, 217, 150, 20)
         Me.Controls.Add(Me.Label6)
         Me.Label8.Name = "Label8"
         Me.Label8.SetBounds(296, 10, 150, 20)
         Me.Controls.Add(Me.Label8)
         Me.Label18.Name = "Label18"
-        Me.Label18.SetBounds(662, 217, 150, 20)
+        Me.Label18.SetBounds(820, 217, 150, 20)
         Me.Controls.Add(Me.Label18)
         Me.Label5.Name = "Label5"
         Me.Label5.SetBounds(10, 37, 150, 20)
         Me.Controls.Add(Me.Label5)
         Me.Label4.Name = "Label4"
-        Me.Label4.SetBounds(484, 145, 150, 20)
+        Me.Label4.SetBounds(296, 109, 150, 20)
         Me.Controls.Add(Me.Label4)
         Me.Label3.Name = "Label3"
-        Me.Label3.SetBounds(296, 109, 150, 20)
+        Me.Label3.SetBounds(484, 145, 150, 20)
         Me.Controls.Add(Me.Label3)
         Me.Label2.Name = "Label2"
         Me.Label2.SetBounds(10, 181, 150, 20)
         Me.Controls.Add(Me.Label2)
         Me.Label1.Name = "Label1"
-        Me.Label1.SetBounds(10, 217, 150, 20)
+        Me.Label1.SetBounds(296, 181, 150, 20)
         Me.Controls.Add(Me.Label1)
         Me.Label7.Name = "Label7"
-        Me.Label7.SetBounds(296, 181, 150, 20)
+        Me.Label7.SetBounds(10, 217, 150, 20)
         Me.Controls.Add(Me.Label7)
         Me.Label9.Name = "Label9"
         Me.Label9.SetBounds(10, 109, 150, 20)
         Me.Controls.Add(Me.Label9)
         Me.Label10.Name = "Label10"
-        Me.Label10.SetBounds(820, 217, 150, 20)
+        Me.Label10.SetBounds(296, 217, 150, 20)
         Me.Controls.Add(Me.Label10)
         Me.Label21.Name = "Label21"
         Me.Label21.SetBounds(10, 244, 150, 20)
