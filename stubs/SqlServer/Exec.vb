@@ -366,6 +366,8 @@ Partial Public Class Session
                 For i = 0 To rd.FieldCount - 1
                     decls.Add(rd.GetDataTypeName(i))
                 Next
+                ' Mono's reader names every integer column INTEGER: an identity is the one SQLite keeps as AUTOINCREMENT.
+                Dim info = If(decls.Contains("INTEGER"), rd.GetSchemaTable(), Nothing)
                 While rd.Read()
                     Dim row(rd.FieldCount - 1) As Object
                     For i = 0 To rd.FieldCount - 1
@@ -385,7 +387,7 @@ Partial Public Class Session
                     Dim name = rd.GetName(i)
                     If name.StartsWith("__c") Then name = ""
                     Dim c = Column.FromDecl(name, decls(i))
-                    If c IsNot Nothing AndAlso decls(i) = "INTEGER" Then c.Identity = True
+                    If c IsNot Nothing AndAlso decls(i) = "INTEGER" Then c.Identity = info.Rows(i)("IsAutoIncrement").Equals(True)
                     If c IsNot Nothing AndAlso decls(i).ToUpperInvariant() = "INTEGER" Then c.Size = If(rs.Rows.Any(Function(r) TypeOf r(i) Is Long AndAlso Math.Abs(CLng(r(i))) > Integer.MaxValue), 8, 4)
                     rs.Columns.Add(If(c, Column.FromValues(name, rs.Rows, i)))
                 Next

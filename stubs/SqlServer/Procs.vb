@@ -183,6 +183,15 @@ Partial Public Class Session
                 End If
                 Out.Message(False, 15477, 10, "Caution: Changing any part of an object name could break scripts and stored procedures.", "sp_rename", 1)
                 Return 0
+            Case "sp_pkeys"
+                ' A table's primary key, a row a column: the columns its CREATE TABLE declares PRIMARY KEY
+                ' (not the AUTOINCREMENT one an identity becomes) or those of the index that ADD
+                ' CONSTRAINT PK_... made.
+                Dim t = ResultSet.AsText(If(args.FirstOrDefault(Function(a) String.Equals(a.Name, "table_name", StringComparison.OrdinalIgnoreCase)), args(0)).Value).Replace("'", "''")
+                Dim s = If(db Is Nothing, "main", SchemaFor(db).Trim("["c, "]"c)), q = "'" & If(db, Database).Replace("'", "''") & "' AS TABLE_QUALIFIER, 'dbo' AS TABLE_OWNER, '" & t & "' AS TABLE_NAME, "
+                Send(Query("SELECT " & q & "name AS COLUMN_NAME, pk AS KEY_SEQ, 'PK_" & t & "' AS PK_NAME FROM pragma_table_info('" & t & "', '" & s & "') WHERE pk > 0 AND (SELECT sql FROM [" & s & "].sqlite_master WHERE type = 'table' AND name = '" & t & "' COLLATE NOCASE) NOT LIKE '%AUTOINCREMENT%' " &
+                           "UNION ALL SELECT " & q & "i.name, i.seqno + 1, l.name FROM pragma_index_list('" & t & "', '" & s & "') l JOIN pragma_index_info(l.name, '" & s & "') i WHERE l.name LIKE 'PK\_%' ESCAPE '\' ORDER BY 5"))
+                Return 0
             Case "sp_dboption", "sp_configure", "sp_msset_oledb_prop", "sp_addextendedproperty", "sp_dropextendedproperty", "sp_updateextendedproperty",
                  "sp_updatestats", "sp_addlogin", "sp_grantdbaccess", "sp_grantlogin", "sp_addsrvrolemember", "sp_addrolemember", "sp_changedbowner", "sp_defaultdb", "sp_recompile"
                 Return 0   ' server and database options: accepted
