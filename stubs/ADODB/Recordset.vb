@@ -1,6 +1,7 @@
 ' Stand-in for the ADODB COM library: Recordset, Fields and Field. A Recordset reads its rows
-' into memory (a DataTable), moves over them, filters them, and writes AddNew/Update/Delete back
-' with parameterised INSERT/UPDATE/DELETE on the table it was read from.
+' into memory (a DataTable), with the table's key columns hidden after the selected ones, moves
+' over them, filters them, and writes AddNew/Update/Delete back with parameterised
+' INSERT/UPDATE/DELETE on the table it was read from, finding a row by its key.
 Imports System.Data.SqlClient
 Imports System.Runtime.InteropServices
 Imports System.Text.RegularExpressions
@@ -32,6 +33,10 @@ Public Class Recordset
     Private mBase As String
     Private mBaseCols As Dictionary(Of String, String)
     Private mIdentity As String
+    ''' <summary>The base table's key columns (its primary key, else its identity column) and how
+    ''' many of them the rows carry, hidden, after the selected fields.</summary>
+    Private mKeys As List(Of String)
+    Private mHidden As Integer
     Private mFields As New Fields(Me)
 
     Public Property ActiveConnection As Object
@@ -82,8 +87,8 @@ Public Class Recordset
             If Not Given(ActiveConnection) Then mActive = command.ActiveConnection
             Dim ccn = TryCast(mActive, Connection)
             If ccn Is Nothing Then ccn = New Connection() : ccn.Open(CStr(mActive))
-            command.LoadInto(Me, ccn)
             mBase = BaseTable(command.CommandText)
+            command.LoadInto(Me, ccn)
             Exit Sub
         End If
         Dim cn = TryCast(mActive, Connection)
@@ -106,10 +111,59 @@ Public Class Recordset
         Load(cn, sql, Nothing, Nothing, cn.CommandTimeout)
     End Sub
 
-    ''' <summary>The table a SELECT reads first, where AddNew/Update/Delete write back.</summary>
+    ''' <summary>The table a SELECT reads first, in its own FROM (not a subquery's), where
+    ''' AddNew/Update/Delete write back.</summary>
     Private Shared Function BaseTable(sql As String) As String
-        Dim m = Regex.Match(sql, "^\s*select\b.*?\bfrom\s+((?:\[[^\]]+\]|[\w#@$]+)(?:\s*\.\s*(?:\[[^\]]+\]|[\w#@$]*))*)", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
-        Return If(m.Success, m.Groups(1).Value, Nothing)
+        Dim at = FromAt(sql)
+        Dim m = Regex.Match(sql.Substring(Math.Max(at, 0)), "^from\s+" & TableName, RegexOptions.IgnoreCase)
+        Return If(at >= 0 AndAlso m.Success, m.Groups(1).Value, Nothing)
+    End Function
+
+    Private Const TableName = "((?:\[[^\]]+\]|[\w#@$]+)(?:\s*\.\s*(?:\[[^\]]+\]|[\w#@$]*))*)"
+
+    ''' <summary>Where the FROM of a SELECT stands, outside quotes and parentheses; -1 for none.</summary>
+    Private Shared Function FromAt(sql As String) As Integer
+        Dim m = Regex.Match(Outer(sql), "^\s*select\b.*?\bfrom\s", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
+        Return If(m.Success, m.Index + m.Length - 5, -1)
+    End Function
+
+    ''' <summary>The statement with what stands in quotes, brackets or parentheses blanked out.</summary>
+    Private Shared Function Outer(sql As String) As String
+        Dim top As New Text.StringBuilder(sql)
+        Dim depth = 0, quote As Char = Nothing
+        For i = 0 To sql.Length - 1
+            Dim c = sql(i)
+            If quote <> Nothing Then
+                If c = quote Then quote = Nothing
+            ElseIf c = "'"c OrElse c = """"c Then
+                quote = c
+            ElseIf c = "["c Then
+                quote = "]"c
+            ElseIf c = "("c Then
+                depth += 1
+                If depth = 1 Then Continue For
+            ElseIf c = ")"c Then
+                depth -= 1
+            End If
+            If quote <> Nothing OrElse depth > 0 Then top(i) = " "c
+        Next
+        Return top.ToString()
+    End Function
+
+    ''' <summary>The SELECT with the base table's key columns added after its own, as ADO fetches them
+    ''' with the rows to find the current row again; as it is where the table has no key or the rows
+    ''' are no table rows (DISTINCT, GROUP BY, UNION, aggregates).</summary>
+    Private Function WithKeys(sql As String) As String
+        Dim at = FromAt(sql)
+        If at < 0 OrElse Regex.IsMatch(Outer(sql), "\b(distinct|group\s+by|having|union|except|intersect|into)\b|\b(sum|count|min|max|avg)\s*\(", RegexOptions.IgnoreCase) Then Return sql
+        LearnBase()
+        If mKeys.Count = 0 Then Return sql
+        ' The keys are read through the table's alias where the FROM gives one.
+        Dim m = Regex.Match(sql.Substring(at), "^from\s+" & TableName & "(?:\s+(?:as\s+)?(?!(?:where|inner|left|right|full|cross|join|order|with|option)\b)(\[[^\]]+\]|\w+))?", RegexOptions.IgnoreCase)
+        Dim source = If(m.Groups(2).Success, m.Groups(2).Value, mBase.Split("."c).Last().Trim())
+        If Not source.StartsWith("[") Then source = "[" & source & "]"
+        mHidden = mKeys.Count
+        Return sql.Substring(0, at) & String.Concat(mKeys.Select(Function(k, n) ", " & source & ".[" & k & "] AS [__key" & n & "] ")) & sql.Substring(at)
     End Function
 
     Private Shared Function Given(o As Object) As Boolean
@@ -124,19 +178,21 @@ Public Class Recordset
         mSql = sql
         mBaseCols = Nothing
         mIdentity = Nothing
+        mHidden = 0
         Dim table As DataTable = Nothing
         Dim affected As Integer
         Try
-            Using cmd = cn.NewCommand(sql, timeout)
+            Using cmd = cn.NewCommand(If(mBase IsNot Nothing AndAlso LockType <> LockTypeEnum.adLockReadOnly, WithKeys(sql), sql), timeout)
                 If setup IsNot Nothing Then setup(cmd)
                 Using rd = cmd.ExecuteReader()
                     Do
                         If rd.FieldCount > 0 AndAlso table Is Nothing Then
                             table = New DataTable()
-                            ReDim mNames(rd.FieldCount - 1)
+                            ReDim mNames(rd.FieldCount - 1 - mHidden)
                             For i = 0 To rd.FieldCount - 1
-                                mNames(i) = rd.GetName(i)
-                                table.Columns.Add(If(table.Columns.Contains(mNames(i)), mNames(i) & "~" & i, mNames(i)), rd.GetFieldType(i))
+                                Dim name = rd.GetName(i)
+                                If i < mNames.Length Then mNames(i) = name
+                                table.Columns.Add(If(table.Columns.Contains(name), name & "~" & i, name), rd.GetFieldType(i))
                             Next
                             Dim values(rd.FieldCount - 1) As Object
                             Do While rd.Read()
@@ -301,7 +357,10 @@ Public Class Recordset
     ' ---- values ----
 
     Friend Function GetValue(i As Integer) As Object
-        Return CurrentRow()(i)
+        Dim row = CurrentRow()
+        ' A field of a new record that nothing has set yet is Empty (Nothing here), not Null, in ADO.
+        If row Is mNew AndAlso Not mEdited.Contains(i) Then Return Nothing
+        Return row(i)
     End Function
 
     Friend Sub SetValue(i As Integer, value As Object)
@@ -310,7 +369,11 @@ Public Class Recordset
         Dim f = TryCast(value, Field)
         If f IsNot Nothing Then value = f.Value
         If value Is Nothing Then value = DBNull.Value
+        Dim code = Type.GetTypeCode(mTable.Columns(i).DataType)
         Try
+            ' Text set into a number, date or bit field is read as ADO reads it, in the user's locale
+            ' ("1.500,00" is 1500 in Italy).
+            If TypeOf value Is String AndAlso code <> TypeCode.String AndAlso code <> TypeCode.Object Then value = CompilerServices.Conversions.ChangeType(value, mTable.Columns(i).DataType)
             row(i) = value
         Catch ex As Exception
             Throw AdoError.Create(AdoError.Failed, "Multiple-step operation generated errors. Check each status value.")
@@ -332,7 +395,7 @@ Public Class Recordset
         CheckOpen()
         Dim list As New List(Of Object())
         For p = Math.Max(mPos, 0) To mRows.Count - 1
-            list.Add(mRows(p).ItemArray)
+            list.Add(mRows(p).ItemArray.Take(mNames.Length).ToArray())
         Next
         mPos = mRows.Count
         Return list
@@ -404,13 +467,18 @@ Public Class Recordset
         Next
         Dim sql = If(cols.Count = 0, "INSERT INTO " & mBase & " DEFAULT VALUES",
                      "INSERT INTO " & mBase & " (" & String.Join(", ", cols) & ") VALUES (" & String.Join(", ", pars) & ")")
+        ' The new identity goes to its field where it is selected and to the hidden key where that is it.
         Dim idCol = If(mIdentity Is Nothing, -1, Array.FindIndex(mNames, Function(n) String.Equals(n, mIdentity, StringComparison.OrdinalIgnoreCase)))
-        If idCol >= 0 AndAlso Not mEdited.Contains(idCol) Then sql &= "; SELECT SCOPE_IDENTITY()"
+        If idCol >= 0 AndAlso mEdited.Contains(idCol) Then idCol = -1
+        Dim idKey = If(mIdentity Is Nothing OrElse mHidden = 0, -1, mKeys.FindIndex(Function(k) String.Equals(k, mIdentity, StringComparison.OrdinalIgnoreCase)))
+        If idCol >= 0 OrElse idKey >= 0 Then sql &= "; SELECT SCOPE_IDENTITY()"
         cmd.CommandText = sql
         Try
-            If idCol >= 0 AndAlso Not mEdited.Contains(idCol) Then
+            If idCol >= 0 OrElse idKey >= 0 Then
                 Dim id = cmd.ExecuteScalar()
-                If id IsNot Nothing AndAlso Not IsDBNull(id) Then mNew(idCol) = Convert.ChangeType(id, mTable.Columns(idCol).DataType)
+                For Each i In {idCol, If(idKey < 0, -1, mNames.Length + idKey)}
+                    If i >= 0 AndAlso id IsNot Nothing AndAlso Not IsDBNull(id) Then mNew(i) = Convert.ChangeType(id, mTable.Columns(i).DataType)
+                Next
             Else
                 cmd.ExecuteNonQuery()
             End If
@@ -419,6 +487,7 @@ Public Class Recordset
         Finally
             cmd.Dispose()
         End Try
+        KeepKeys(mNew)
         mTable.Rows.Add(mNew)
         mNew.AcceptChanges()
         mRows.Add(mNew)
@@ -441,8 +510,18 @@ Public Class Recordset
         Else
             cmd.Dispose()
         End If
+        KeepKeys(row)
         row.AcceptChanges()
         mEdited.Clear()
+    End Sub
+
+    ''' <summary>A key field the code has set is the row's key from now on.</summary>
+    Private Sub KeepKeys(row As DataRow)
+        For n = 0 To mHidden - 1
+            Dim k = mKeys(n)
+            Dim i = Array.FindIndex(mNames, Function(x) String.Equals(x, k, StringComparison.OrdinalIgnoreCase))
+            If i >= 0 AndAlso mEdited.Contains(i) Then row(mNames.Length + n) = row(i)
+        Next
     End Sub
 
     Private Sub Execute(cmd As SqlCommand, mustTouch As Boolean)
@@ -457,9 +536,15 @@ Public Class Recordset
         If mustTouch AndAlso n = 0 Then Throw AdoError.Create(AdoError.RowNotFound)
     End Sub
 
-    ''' <summary>A row is found by its identity column where the table has one, else by all its original values.</summary>
+    ''' <summary>A row is found by the key fetched with it; where there is none (a table without key,
+    ''' rows that are no table rows), by its identity column if selected, else by all its original values.</summary>
     Private Function WhereClause(row As DataRow, cmd As SqlCommand) As String
         Dim conds As New List(Of String)
+        For n = 0 To mHidden - 1
+            Dim v = row(mNames.Length + n)
+            conds.Add("[" & mKeys(n) & "]" & If(IsDBNull(v), " IS NULL", " = " & AddParameter(cmd, v)))
+        Next
+        If mHidden > 0 Then Return " WHERE " & String.Join(" AND ", conds)
         Dim byId = mIdentity IsNot Nothing AndAlso mNames.Contains(mIdentity, StringComparer.OrdinalIgnoreCase)
         For i = 0 To mNames.Length - 1
             If Not IsBaseColumn(i) Then Continue For
@@ -481,28 +566,42 @@ Public Class Recordset
         Return name
     End Function
 
-    ''' <summary>A command on the recordset's connection, after learning the source table's
-    ''' columns and identity column (SELECT * FROM table WHERE 1 = 0) the first time.</summary>
+    ''' <summary>A command on the recordset's connection, the source table learnt first.</summary>
     Private Function NewWriteCommand(sql As String) As SqlCommand
         If mBase Is Nothing Then Throw AdoError.Create(AdoError.NotAllowed)
-        If mBaseCols Is Nothing Then
-            Dim cols As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
-            Try
-                Using c = mConn.NewCommand("SELECT * FROM " & mBase & " WHERE 1 = 0", mConn.CommandTimeout), rd = c.ExecuteReader()
+        LearnBase()
+        Return mConn.NewCommand(sql, mConn.CommandTimeout)
+    End Function
+
+    ''' <summary>Learns the source table's columns and identity column (SELECT * FROM table WHERE 1 = 0)
+    ''' and its primary key (sp_pkeys), once a load; the key is the identity where there is no primary key.</summary>
+    Private Sub LearnBase()
+        If mBaseCols IsNot Nothing Then Return
+        Dim cols As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
+        mKeys = New List(Of String)
+        Dim parts = mBase.Split("."c)
+        Try
+            Using c = mConn.NewCommand("SELECT * FROM " & mBase & " WHERE 1 = 0; EXEC " & If(parts.Length > 2, parts(0).Trim() & "..", "") & "sp_pkeys @table_name = @t", mConn.CommandTimeout)
+                c.Parameters.AddWithValue("@t", parts.Last().Trim().Trim("["c, "]"c))
+                Using rd = c.ExecuteReader()
                     Dim schema = rd.GetSchemaTable()
                     For Each r As DataRow In schema.Rows
                         Dim n = CStr(r("ColumnName"))
                         cols(n) = n
                         If schema.Columns.Contains("IsAutoIncrement") AndAlso TypeOf r("IsAutoIncrement") Is Boolean AndAlso CBool(r("IsAutoIncrement")) Then mIdentity = n
                     Next
+                    rd.NextResult()
+                    While rd.Read()
+                        mKeys.Add(CStr(rd("COLUMN_NAME")))
+                    End While
                 End Using
-            Catch ex As Exception
-                Throw AdoError.From(ex)
-            End Try
-            mBaseCols = cols
-        End If
-        Return mConn.NewCommand(sql, mConn.CommandTimeout)
-    End Function
+            End Using
+        Catch ex As Exception
+            Throw AdoError.From(ex)
+        End Try
+        If mKeys.Count = 0 AndAlso mIdentity IsNot Nothing Then mKeys.Add(mIdentity)
+        mBaseCols = cols
+    End Sub
 
     Private Function IsBaseColumn(i As Integer) As Boolean
         Return mBaseCols.ContainsKey(mNames(i))
