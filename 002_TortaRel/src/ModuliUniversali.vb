@@ -758,9 +758,9 @@ L0:
         Return Giorno
     End Function
 
-    Public Function GiornoSettimana(ByRef Data As Date) As String
+    Public Function GiornoSettimana(ByVal Data As Date) As String
 
-        ' Data is ByRef, so the caller's date also moves back one day. The shift pairs with the
+        ' Data moves back one day (a copy: the caller's date stays). The shift pairs with the
         ' lookup below. F_Giorno counts from Sunday, but WeekdayName reads the index from the
         ' system's first day. On a Monday-first system a Tuesday becomes Monday, which is index 2,
         ' and index 2 reads back as Tuesday.

@@ -678,8 +678,8 @@ Err:
         F_Giorno = Microsoft.VisualBasic.DateAndTime.Weekday(Data, Microsoft.VisualBasic.FirstDayOfWeek.Sunday)
     End Function
 
-    Public Function GiornoSettimana(ByRef Data As Date) As String
-        ' Data is ByRef, so the caller's variable also moves back one day. The shift is needed
+    Public Function GiornoSettimana(ByVal Data As Date) As String
+        ' Data moves back one day (a copy: the caller's date stays). The shift is needed
         ' because F_Giorno counts from Sunday while WeekdayName counts from the system's first
         ' day. With Monday as the first day, a Monday becomes Sunday, F_Giorno gives 1, and
         ' WeekdayName(1) names Monday.
