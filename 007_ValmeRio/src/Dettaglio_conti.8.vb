@@ -370,6 +370,7 @@ Partial Friend Class Dettaglio_conti
         VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & " , 0"
         VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & " , 0"
         VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & " , 0"
+        VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & " , 0"
         VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & "  , " & IdValuta
         VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & "  , " & VariabiliComuni.Id_Progetto
         VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & "  , idconto"
