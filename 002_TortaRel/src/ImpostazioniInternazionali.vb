@@ -240,11 +240,14 @@ Module ImpostazioniInternazionali
                 Exit Function
             End If
         End If
-        ' From here any error, from opening the connection, the table creation or the recordset,
-        ' jumps to ErrF_Lingua, which returns "IT" without setting Id_LinguaClient.
+        ' From here any error, from opening the connection or the recordset, jumps to
+        ' ErrF_Lingua, which returns "IT" without setting Id_LinguaClient. The table's creation
+        ' fails once it exists, and that error is ignored.
         On Error GoTo ErrF_Lingua
         ApriDbSede.Apri_SCTemp()
+        On Error Resume Next
         cn_temp.Execute("Create table LinguaClient (id int null, Lingua Nvarchar(2) Null )")
+        On Error GoTo ErrF_Lingua
         With rrcd1
             ' The workstation keeps a single row with id 1. A keyset cursor with pessimistic
             ' locking lets the row be edited and updated in place.
