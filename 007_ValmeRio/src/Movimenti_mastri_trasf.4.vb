@@ -87,12 +87,12 @@ Partial Friend Class Movimenti_mastri_trasf
         ' office and transaction number. The outer WHERE limits the update to rows with such a
         ' link, so unlinked rows keep their number instead of becoming NULL.
         sql = " UPDATE   Transfershq SET NumeroTransazione = "
-        sql = sql & vbCrLf & "  (SELECTNumeroTransazione1"
+        sql = sql & vbCrLf & "  (SELECT NumeroTransazione1"
         sql = sql & vbCrLf & "        FROM    partitadoppiaCollegate"
         sql = sql & vbCrLf & "        WHERE(Form = 'TransferhqLocoIncassoDonor') AND (IDSede = Transfershq.IdSede1) AND (NumeroTransazione = Transfershq.NumeroTransazione) OR"
         sql = sql & vbCrLf & "  (Form = 'TransferhqIncassoDonor') AND (IDSede = Transfershq.IdSede1) AND (NumeroTransazione = Transfershq.NumeroTransazione)) "
         sql = sql & vbCrLf & " WHERE   NOT"
-        sql = sql & vbCrLf & "        (SELECTNumeroTransazione1"
+        sql = sql & vbCrLf & "        (SELECT NumeroTransazione1"
         sql = sql & vbCrLf & "        FROM    partitadoppiaCollegate"
         sql = sql & vbCrLf & "        WHERE(Form = 'TransferhqLocoIncassoDonor') AND (IDSede = Transfershq.IdSede1) AND (NumeroTransazione = Transfershq.NumeroTransazione) OR"
         sql = sql & vbCrLf & "  (Form = 'TransferhqIncassoDonor') AND (IDSede = Transfershq.IdSede1) AND (NumeroTransazione = Transfershq.NumeroTransazione))  IS NULL"
