@@ -181,7 +181,6 @@ Friend Class Cancella_sede
         sql = sql & vbCrLf & "            Where Not Exists(Select IDTransazione from"
         sql = sql & vbCrLf & "            partitadoppia where IdContatto =ClientiRateIncassi.IDFornitore "
         sql = sql & vbCrLf & "            AND IDTransazione = ClientiRateIncassi.Idtransazione)"
-        sql = sql & vbCrLf & ")"
         EseguiSqlComm(sql)
         ' Clears the range and branch, so another deletion needs a fresh choice.
         Inizio.Text = 0
