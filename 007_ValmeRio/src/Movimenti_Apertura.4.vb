@@ -360,7 +360,7 @@ Partial Friend Class Movimenti_Apertura
         sql = sql & vbCrLf & "                   and B.idsede = P.idsede)"
         ' The opening account id is written into the SQL text as a literal.
         sql = sql & vbCrLf & "              and (b.idconto = " & Id_contoApertura() & ")"
-        sql = sql & vbCrLf & "          )))   "
+        sql = sql & vbCrLf & "          ))   "
         ' Datac is a class field, so it keeps this date after the call returns.
         Datac = F_DataEsercizio()
         ' This is an equality test, so only rows whose DataTransazione equals the year's start
