@@ -91,7 +91,7 @@ Partial Module Per_excel
         sql = sql & vbCrLf & " ContoReport, "
         ' If either FirstBudget or Revisions is NULL, Budget is NULL; 1000 + 250 gives 1250.
         sql = sql & vbCrLf & " nomeconto as descrizione, FirstBudget+ Revisions as Budget"
-        sql = sql & vbCrLf & " FROM Progetti inner Join Conti on Progetti.id?conti.idprogetto"
+        sql = sql & vbCrLf & " FROM Progetti inner Join Conti on Progetti.id=conti.idprogetto"
         sql = sql & vbCrLf & " where (Progetti.chiuso =0 or Progetti.chiuso is null) and ("
         sql = sql & vbCrLf & " Progetti.id = 10000001 or "
         sql = sql & vbCrLf & " Progetti.idsede = " & C_Sede & ") "
@@ -109,7 +109,7 @@ Partial Module Per_excel
         sql = sql & vbCrLf & " contatti.idsede = " & C_Sede
         sql = sql & vbCrLf & " or contattisedi.idsede = " & C_Sede
         sql = sql & vbCrLf & " )"
-        sql = sql & vbCrLf & " order by tipoanagrafica,nomesocietà, badge"
+        sql = sql & vbCrLf & " order by tipoanagrafe,nomesocietà, badge"
         ExportRsetInXls("K3", sql)
         GestisciExcel.MyXl.Application.Visible = False
 
