@@ -207,6 +207,7 @@ Partial Friend Class MovimentiFiltri_PdExtra
 
         End If
         F_Filtra = StringaAgg
+        sqlTemp = StringaAgg
     End Function
 
     Private Sub VisualizzaFiltri()

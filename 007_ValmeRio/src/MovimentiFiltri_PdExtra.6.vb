@@ -452,7 +452,7 @@ Partial Friend Class MovimentiFiltri_PdExtra
 
         F_Apertura = F_Apertura & F_Filtra()
 
-        ' The choice between where and and follows sqlTemp, not the text F_Filtra just appended.
+        ' The choice between where and and follows sqlTemp, which holds what F_Filtra appended.
         If Not InStr(1, sqlTemp, "where") = 0 Then
             F_Apertura = F_Apertura & vbCrLf & " and ("
         Else
