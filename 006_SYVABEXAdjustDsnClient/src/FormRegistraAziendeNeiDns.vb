@@ -763,7 +763,7 @@ ControlErr:
             sConnect = ""
             sConnect = sConnect & "Server=" & TxtServer.Text & ";"
             sConnect = sConnect & "database=" & ApriDbSede.Nome_Db & ";"
-            sConnect = sConnect & "Thrusted connection=true;"
+            sConnect = sConnect & "Trusted_connection=true;"
 
         End If
 
