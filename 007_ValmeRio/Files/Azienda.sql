@@ -6964,3 +6964,7 @@ INSERT INTO PrevisionaleCF (IdOrdine, IT, EN) VALUES (4, N'Oneri cash', N'Expend
 GO
 INSERT INTO PrevisionaleCF (IdOrdine, IT, EN) VALUES (5, N'Altri Pagamenti cash', N'Payables Cash')
 GO
+-- The contact names that ChiusuraProgettiUltima reads back for its donor, partner and third-party
+-- boxes (CaricaValore("contatt1", "nomeesocietà", ...)); no schema builder of the parts makes it.
+CREATE VIEW contatt1 AS SELECT IdContatto, NomeSocietà AS NomeESocietà FROM contatti
+GO
