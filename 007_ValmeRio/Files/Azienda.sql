@@ -7083,3 +7083,7 @@ INSERT INTO DatiGenerali (ID, Descrizione, Contatore) VALUES
 SET IDENTITY_INSERT DatiGenerali OFF
 GO
 -- End of the new company's settings rows.
+-- The contact names that ChiusuraProgettiUltima reads back for its donor, partner and third-party
+-- boxes (CaricaValore("contatt1", "nomeesocietà", ...)); no schema builder of the parts makes it.
+CREATE VIEW contatt1 AS SELECT IdContatto, NomeSocietà AS NomeESocietà FROM contatti
+GO
