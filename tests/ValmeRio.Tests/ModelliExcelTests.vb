@@ -1,0 +1,56 @@
+Imports System.Windows.Forms
+Imports Xunit
+
+''' <summary>The exports that fill a template of C:\coge\Files and save it as a workbook of the
+''' user's.</summary>
+Public Class ModelliExcelTests
+    Inherits Contabilita
+    Implements IClassFixture(Of Azienda)
+
+    Public Sub New(ditta As Azienda)
+        MyBase.New(ditta)
+    End Sub
+
+    ''' <summary>Runs a job whose workbook the Save dialog writes, pressed as the user presses it, in
+    ''' a folder of the test's own; returns that folder.</summary>
+    Private Function Salvando(lavoro As Action) As String
+        Dim cartella = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), Ditta.Db & "x")).FullName
+        CType(Azienda.Campo("GestisciExcel", "CommonDialog1"), FileDialog).InitialDirectory = cartella
+        Dim salva As New Timer With {.Interval = 1000}
+        AddHandler salva.Tick, Sub()
+                                   For Each d As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                       If d.Modal AndAlso d.AcceptButton IsNot Nothing AndAlso d.GetType().Name <> "MessageBoxForm" Then d.AcceptButton.PerformClick()
+                                   Next
+                               End Sub
+        salva.Start()
+        Try
+            lavoro()
+        Finally
+            salva.Dispose()
+        End Try
+        Return cartella
+    End Function
+
+    ''' <summary>The trial balance by account with its counterparts (Avvia_Bilanci, Button1) on a
+    ''' service of 500 paid from the bank: the CAccount sheet holds each account group's balance, the
+    ''' TBalance sheet the project's costs, in the workbook saved as ListByAccount_CAcc_.</summary>
+    <Fact>
+    Public Sub BilancioPerContoScriveSaldiEProgetti()
+        Azienda.Sql(Ditta.Db, "insert into gruppicoge (IDGruppo, IdGruppi, Gruppi, category, IDMacro) values (61, 'B.7', @p0, 'C', 1)", "Servizi")
+        Azienda.Sql(Ditta.Db, "update gruppicoge set BudgetItem = IdGruppi, Dettagli = Gruppi")
+        Azienda.Sql(Ditta.Db, "insert into GruppiCogeRiclCee (IDMacroContiCoge, IdCodice) select IDMacro, IdGruppi from gruppicoge where IDGruppo in (31, 61)")
+        For Each riga In {New Object() {100, 31, 0, 500}, New Object() {200, 61, 500, 0}}
+            Azienda.Sql(Ditta.Db, "insert into partitadoppia (NumeroTransazione, IdSede, DataTransazione, DataReport, IdConto, IdGruppo, IdProgetto, IdProgettoRendiconto, IdValuta, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi, Description, IdSedeCompetenza, IdSedeAmm) values (950, 1, @p0, @p0, @p1, @p2, 10000001, 10000001, 1001, @p3, @p4, @p3, @p4, @p5, 1, 1)", New Date(2024, 4, 10), riga(0), riga(1), riga(2), riga(3), "Manutenzione")
+        Next
+        Dim f = Apri("Avvia_Bilanci")
+        Controllo(f, "DataInizio").Text = "01/01/2024"
+        Controllo(f, "DataFine").Text = "31/12/2024"
+        Dim cartella = Salvando(Sub() Clic(f, "Button1"))
+        Using libro As New ClosedXML.Excel.XLWorkbook(IO.Directory.GetFiles(cartella, "ListByAccount_CAcc_*.xlsx").Single())
+            Dim servizi = libro.Worksheet("CAccount").Column(2).CellsUsed().First(Function(c) c.GetString() = "B.7")
+            Assert.Equal(500.0, servizi.CellRight(4).GetDouble())
+            Dim progetto = libro.Worksheet("TBalance").Column(1).CellsUsed().Single(Function(c) c.GetString() = "ONG")
+            Assert.Equal(500.0, progetto.CellRight().GetDouble())
+        End Using
+    End Sub
+End Class
