@@ -310,6 +310,8 @@ Public Class Recordset
         Dim f = TryCast(value, Field)
         If f IsNot Nothing Then value = f.Value
         If value Is Nothing Then value = DBNull.Value
+        ' A field given back its own value (a ByRef argument's copy-back) leaves nothing to write.
+        If mNew Is Nothing AndAlso row(i).Equals(value) Then Return
         Try
             row(i) = value
         Catch ex As Exception
