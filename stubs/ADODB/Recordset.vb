@@ -370,6 +370,8 @@ Public Class Recordset
         If f IsNot Nothing Then value = f.Value
         If value Is Nothing Then value = DBNull.Value
         Dim code = Type.GetTypeCode(mTable.Columns(i).DataType)
+        ' A field given back its own value (a ByRef argument's copy-back) leaves nothing to write.
+        If mNew Is Nothing AndAlso row(i).Equals(value) Then Return
         Try
             ' Text set into a number, date or bit field is read as ADO reads it, in the user's locale
             ' ("1.500,00" is 1500 in Italy).
