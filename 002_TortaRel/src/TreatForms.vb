@@ -71,6 +71,8 @@ Module TreatForms
                 stati.Show()
             Case "TabelleBustePaga"
                 TabelleBustePaga.Show()
+            Case "avvio_1"
+                Avvio_1.Show()
             ' Any unlisted name resets the history to the start form alone.
             Case Else
                 I_load = 0
@@ -103,6 +105,8 @@ Module TreatForms
                 stati.Visible = True
             Case "TabelleBustePaga"
                 TabelleBustePaga.Visible = True
+            Case "avvio_1"
+                Avvio_1.Visible = True
             Case Else
                 I_load = 0
                 ReDim L_Form(0)
