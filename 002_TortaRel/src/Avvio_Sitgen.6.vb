@@ -65,13 +65,17 @@ Partial Public Class Avvio_Sitgen
         SalvaOpzione("datiGenerali", "id = 15", "Contatore", Check13.CheckState * -1)
     End Sub
 
-    ' The standard VAT treatment, read back by Id_TraIvaStandard.
+    ' The standard VAT treatment with the rate, deduction and code the form shows for it, read
+    ' back by Id_TraIvaStandard and Id_AliquotaStandard.
     Private Sub Command1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Command1.Click
         If IsNt(C_TraIva) Then Exit Sub
         Dim rs As New ADODB.Recordset
         rs.Open("IvaAliquotaStandard", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If rs.EOF Then rs.AddNew()
         rs.Fields("IdTipo").Value = C_TraIva
+        rs.Fields("aliquota").Value = CDbl(Aliquota.Text)
+        rs.Fields("detrazione").Value = CDbl(Detrazione.Text)
+        rs.Fields("Sigla").Value = Sigla.Text
         rs.Update()
         rs.Close()
     End Sub
