@@ -63,6 +63,8 @@ Partial Public Class Avvio_Sitgen
         End If
         ' The reload after saving brings back NomeConto and the gruppicoge details for the new
         ' account, which the saved row does not hold.
+        Apri_Cs()
+        Command04 = cs.CreateCommand
         Select Case OrigineDatiConti
             Case 1
                 Label14.Text = "Tabella Conti Buste paga"

@@ -51,7 +51,6 @@ Friend Class CaricaSedeCentrale
 		rrcd1.Update()
 		
 		rrcd1.Close()
-		rrcd1 = Nothing
 		
 		Close_rrcd()
 		
@@ -137,6 +136,8 @@ Friend Class CaricaSedeCentrale
 	Private Sub ridimensiona()
 		
         On Error Resume Next
+        Apri_Cs()
+        Command01 = cs.CreateCommand
         ' The inner join lists only offices whose IdStato matches a row in Stati. Column order
         ' fixes the grid indices used below: 0 IdSede, 4 and 5 the two IdStato, 6 DescStato.
         Command01.CommandText = "SELECT E.IdSede, E.Città, E.Indirizzo, E.StatoOProvincia, E.IdStato, S.IdStato, S.DescStato FROM ElencoSedi AS E INNER JOIN Stati AS S ON E.IdStato = S.IdStato order by e.idsede"
@@ -144,7 +145,7 @@ Friend Class CaricaSedeCentrale
 		StringaExportDataGrid1 = Command01.CommandText
 		elenco.Clear()
 		elenco.Load(Command01.ExecuteReader())
-		' Command01 is disposed here, so this load runs only once, from Load.
+		' Command01 is disposed here; each load makes a new one on the cs it opens.
 		Command01.Dispose()
 		
 		
