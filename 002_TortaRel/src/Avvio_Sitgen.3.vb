@@ -161,7 +161,10 @@ Partial Public Class Avvio_Sitgen
       Me.Hide()
    End Sub
 
+   ' TabelleBustePaga edits the contact type in Id_Tipo: the one double-clicked in DataGrid4
+   ' while it shows tipoanagrafica.
    Private Sub Command5_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command5.Click
+      If OrigineDatiConti = 0 Then Id_Tipo = id_tabella
       Call LoadForm("TabelleBustePaga", True)
       Me.Hide()
    End Sub

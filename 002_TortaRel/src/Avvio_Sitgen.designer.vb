@@ -368,9 +368,9 @@ Partial Class Avvio_Sitgen
         Me.DCBitems4.SetBounds(10, 400, 450, 21)
         Me.DCBitems4.Enabled = False
         Me.Frame8.Controls.Add(Me.DCBitems4)
-        Me.Command5.SetBounds(520, 395, 220, 30)
+        Me.Command5.SetBounds(570, 15, 180, 30)
         Me.Command5.Text = "Tabelle Buste Paga"
-        Me.Frame8.Controls.Add(Me.Command5)
+        Me.Frame2.Controls.Add(Me.Command5)
         Me.Label21.SetBounds(5, 532, 190, 20)
         Me.Controls.Add(Me.Label21)
         Me.ProgressBar1.SetBounds(200, 535, 590, 12)
