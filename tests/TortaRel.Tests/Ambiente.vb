@@ -33,9 +33,10 @@ Friend Module Ambiente
     End Function
 
     ''' <summary>CoGeDatiAzienda made by the suite's own CreaCoGeAzienda.CreaDBAzienda, a new company
-    ''' database with the tables of Azienda.sql, its link_programma row, and cn opened on it by
-    ''' Apri_Sede. Returns the database name.</summary>
-    Public Function NuovaAzienda() As String
+    ''' database with the tables of Azienda.sql (or of the schema file named, whose statements end
+    ''' with ; or a GO line), its link_programma row, and cn opened on it by Apri_Sede. Returns the
+    ''' database name.</summary>
+    Public Function NuovaAzienda(Optional schema As String = "Azienda.sql") As String
         ApriDbSede.Leggi_Server()
         ApriDbSede.Leggi_ServerLocal()
         If Not AziendeCreate Then
@@ -45,8 +46,8 @@ Friend Module Ambiente
         End If
         Dim nome = "TortaRelT" & Guid.NewGuid().ToString("N").Substring(0, 8)
         Sql("master", "CREATE DATABASE [" & nome & "]")
-        Dim righe = File.ReadAllLines(Path.Combine(Cartella(), "Azienda.sql"))
-        For Each istruzione In String.Join(vbLf, righe.Where(Function(r) Not r.StartsWith("--"))).Split(";"c)
+        Dim righe = File.ReadAllLines(Path.Combine(Cartella(), schema))
+        For Each istruzione In Text.RegularExpressions.Regex.Split(String.Join(vbLf, righe.Where(Function(r) Not r.StartsWith("--"))), ";|^GO\s*$", Text.RegularExpressions.RegexOptions.Multiline)
             If istruzione.Trim() <> "" Then Sql(nome, istruzione)
         Next
         Dim id = CInt(Sql("CoGeDatiAzienda", "INSERT INTO link_programma (NomeAzienda, dbname, npw_sql) VALUES (@p0, @p0, 'npw_locale_sql.mdb'); SELECT @@IDENTITY", nome).Rows(0)(0))
@@ -82,11 +83,13 @@ Friend Module Ambiente
     End Function
 
     ''' <summary>Disposes every form a test left open, without the Closed handlers that would open
-    ''' the next form of the chain.</summary>
+    ''' the next form of the chain, and pumps the messages once: under Mono a closed form's window
+    ''' stays on the X screen until then, where the next test that looks for windows finds it.</summary>
     Public Sub ChiudiForm()
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
             f.Dispose()
         Next
+        Application.DoEvents()
     End Sub
 
     ''' <summary>Raises one of a control's events through its own On... method, as the user's
