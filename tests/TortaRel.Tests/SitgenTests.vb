@@ -1,5 +1,3 @@
-Imports System.IO
-Imports System.Text.RegularExpressions
 Imports Xunit
 
 ''' <summary>
@@ -11,20 +9,8 @@ Public Class SitgenTests
     Private Shared ReadOnly Ditta As String = AziendaDemo()
 
     Private Shared Function AziendaDemo() As String
-        ApriDbSede.Leggi_Server()
-        ApriDbSede.Leggi_ServerLocal()
-        Dim trovato As Boolean
-        CreaCoGeAzienda.CreaDBAzienda(trovato)
-        Dim nome = "TortaRelD" & Guid.NewGuid().ToString("N").Substring(0, 8)
-        Sql("master", "CREATE DATABASE [" & nome & "]")
-        For Each lotto In Regex.Split(File.ReadAllText("C:/coge/Files/Azienda.sql"), "^GO\s*$", RegexOptions.Multiline)
-            If lotto.Trim() <> "" Then Sql(nome, lotto)
-        Next
+        Dim nome = NuovaAzienda("AziendaCompleta.sql")
         Sql(nome, "INSERT INTO sede (IdSede, Città, IdStato) VALUES (1, @p0, 1)", "Roma")
-        Dim id = CInt(Sql("CoGeDatiAzienda", "INSERT INTO link_programma (NomeAzienda, dbname) VALUES (@p0, @p0); SELECT @@IDENTITY", nome).Rows(0)(0))
-        ApriDbSede.NomePc = Terminale
-        ApriDbSede.Id_Azienda = id
-        ModaliChiuse(Sub() ApriDbSede.Apri_Sede(id))
         Return nome
     End Function
 
