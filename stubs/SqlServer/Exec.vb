@@ -357,6 +357,10 @@ Partial Public Class Session
         End Using
     End Function
 
+    ''' The reader's GetSchemaTable(wantUniqueInfo, wantDefaultValue), which is not public: without the
+    ''' index look-ups it tells a column's AUTOINCREMENT at a fiftieth of the full one's cost.
+    Private Shared ReadOnly SchemaWithoutIndexes As Reflection.MethodInfo = GetType(SqliteDataReader).GetMethod("GetSchemaTable", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance, Nothing, {GetType(Boolean), GetType(Boolean)}, Nothing)
+
     ''' Runs a query and reads all its rows, with the columns typed as SQL Server would.
     Public Function Query(sql As String) As ResultSet
         PendingError = Nothing
@@ -368,7 +372,7 @@ Partial Public Class Session
                     decls.Add(rd.GetDataTypeName(i))
                 Next
                 ' Mono's reader names every integer column INTEGER: an identity is the one SQLite keeps as AUTOINCREMENT.
-                Dim info = If(decls.Contains("INTEGER"), rd.GetSchemaTable(), Nothing)
+                Dim info = If(decls.Contains("INTEGER"), CType(SchemaWithoutIndexes.Invoke(rd, {False, False}), DataTable), Nothing)
                 While rd.Read()
                     Dim row(rd.FieldCount - 1) As Object
                     For i = 0 To rd.FieldCount - 1
