@@ -6,18 +6,7 @@ Partial Friend Class ChiusuraPatrimoniali
     ''' ChiusuraPatrimonialiC's Command1 does with its own Estingui(1, 1).
     ''' </summary>
     Private Sub Command1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command1.Click
-        With rrcd3
-            .Open(StringaExportDataGrid1, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
-            Do While .EOF = False
-                C_ProgettoTemp = .Fields("idprogettorendiconto").Value
-                If .Fields("Spunta").Value = -1 And ControllaDate(CDate(DataReg.Text), CDate(DataReg.Text), Id_Progetto, 0) = False Then
-                    MsgBox(S_WrongDate & " " & CaricaValore("Progetti", "titolobreve", "id", C_ProgettoTemp))
-                    DataReg.Focus() : .Close() : Exit Sub
-                End If
-                .MoveNext()
-            Loop
-            .Close()
-        End With
+        If Not DateAperte() Then Exit Sub
 
         If MsgBox(S_Sicuro, MsgBoxStyle.Question + MsgBoxStyle.YesNo) = MsgBoxResult.No Then Exit Sub
         Inizio = 0
@@ -85,18 +74,7 @@ Partial Friend Class ChiusuraPatrimoniali
         If IsNt(Data.Text) Or IsDate(Data.Text) = False Then Errore = True : MsgBox(S_WrongDate) : Data.Focus() : Exit Sub
         If IsNt(DataReg.Text) Or IsDate(DataReg.Text) = False Then Errore = True : MsgBox(S_WrongDate) : DataReg.Focus() : Exit Sub
         On Error Resume Next
-        With rrcd3
-            .Open(StringaExportDataGrid1, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
-            Do While .EOF = False
-                C_ProgettoTemp = .Fields("idprogettorendiconto").Value
-                If .Fields("Spunta").Value = -1 And ControllaDate(CDate(DataReg.Text), CDate(DataReg.Text), Id_Progetto, 0) = False Then
-                    MsgBox(S_WrongDate & " " & CaricaValore("Progetti", "titolobreve", "id", C_ProgettoTemp))
-                    DataReg.Focus() : .Close() : Exit Sub
-                End If
-                .MoveNext()
-            Loop
-            .Close()
-        End With
+        If Not DateAperte() Then Exit Sub
         Ridimensiona()
         If IsNt(DataGrid1.Rows.Count) Then Exit Sub
         PosStart1 = DataGrid1.FirstDisplayedScrollingRowIndex
@@ -173,18 +151,7 @@ Partial Friend Class ChiusuraPatrimoniali
         If IsNt(DataReg.Text) Or IsDate(DataReg.Text) = False Then Errore = True : MsgBox(S_WrongDate) : Data.Focus() : Exit Sub
 
         On Error Resume Next
-        With rrcd3
-            .Open(StringaExportDataGrid1, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
-            Do While Not .EOF
-                C_ProgettoTemp = .Fields("idprogettorendiconto").Value
-                If .Fields("Spunta").Value = -1 And ControllaDate(CDate(DataReg.Text), CDate(DataReg.Text), Id_Progetto, 0) = False Then
-                    MsgBox(S_WrongDate & " " & CaricaValore("Progetti", "titolobreve", "id", C_ProgettoTemp))
-                    DataReg.Focus() : .Close() : Exit Sub
-                End If
-                .MoveNext()
-            Loop
-            .Close()
-        End With
+        If Not DateAperte() Then Exit Sub
         Ridimensiona()
         If IsNt(DataGrid1.Rows.Count) Then Exit Sub
         PosStart1 = DataGrid1.FirstDisplayedScrollingRowIndex
@@ -236,4 +203,24 @@ Partial Friend Class ChiusuraPatrimoniali
         Ridimensiona()
         CaricaChiusure()
     End Sub
+
+    ''' <summary>
+    ''' Whether the registration date is open for the project of every ticked balance, as each
+    ''' button checks before it posts; else it names the project and sends the focus to the date.
+    ''' </summary>
+    Private Function DateAperte() As Boolean
+        With rrcd3
+            .Open(StringaExportDataGrid1, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+            Do While .EOF = False
+                C_ProgettoTemp = .Fields("idprogettorendiconto").Value
+                If .Fields("Spunta").Value = -1 And ControllaDate(CDate(DataReg.Text), CDate(DataReg.Text), Id_Progetto, 0) = False Then
+                    MsgBox(S_WrongDate & " " & CaricaValore("Progetti", "titolobreve", "id", C_ProgettoTemp))
+                    DataReg.Focus() : .Close() : Return False
+                End If
+                .MoveNext()
+            Loop
+            .Close()
+        End With
+        Return True
+    End Function
 End Class
