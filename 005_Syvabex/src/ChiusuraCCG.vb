@@ -708,7 +708,7 @@ esci:
     Private Sub DCBLineCCG_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles DCBLineCCG.SelectionChangeCommitted
         If DCBLineCCG.SelectedValue Is Nothing Then Exit Sub
         C_ContoCCG = DCBLineCCG.SelectedValue
-        DCBLineCCG.Text = DCBLineCCG.SelectedItem.ToString()
+        DCBLineCCG.Text = DCBLineCCG.GetItemText(DCBLineCCG.SelectedItem)
         If IsNt(C_ContoCCG) Then Exit Sub
         ButtonCCG.Focus()
 
@@ -1186,7 +1186,7 @@ esci:
     Private Sub DcProgettoL_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles DcProgettoL.SelectionChangeCommitted
         If DcProgettoL.SelectedValue Is Nothing Then Exit Sub
         C_Progetto = DcProgettoL.SelectedValue
-        DcProgettoL.Text = DcProgettoL.SelectedItem.ToString()
+        DcProgettoL.Text = DcProgettoL.GetItemText(DcProgettoL.SelectedItem)
         Me.Cursor = System.Windows.Forms.Cursors.Default
         Data.Text = ""
         DataReg.Text = ""
@@ -1314,7 +1314,7 @@ esci:
     Private Sub DCSede_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles DCSede.SelectionChangeCommitted
         If DCSede.SelectedValue Is Nothing Then Exit Sub
         C_Sede = DCSede.SelectedValue
-        DCSede.Text = DCSede.SelectedItem.ToString()
+        DCSede.Text = DCSede.GetItemText(DCSede.SelectedItem)
 
         If Not IsNt(C_Sede) Then
             DCSede.Text = CaricaValore("elencosedi", "città", "idsede", C_Sede)

@@ -192,7 +192,7 @@ salvataggioErr:
         ' Committing a choice in the combo saves it at once, so picking an account adds it to the
         ' list.
         C_Conto = DataCombo1.SelectedValue
-        DataCombo1.Text = DataCombo1.SelectedItem.ToString
+        DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem)
         ApriDbSede.Errore = False
         Call Salvataggio()
     End Sub

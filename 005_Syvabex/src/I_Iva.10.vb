@@ -38,7 +38,7 @@ Partial Friend Class I_Iva
         ' With nothing selected, C_Valuta keeps its previous value.
         If DataCombo3.SelectedValue Is Nothing Then Exit Sub
         C_Valuta = DataCombo3.SelectedValue
-        DataCombo3.Text = DataCombo3.SelectedItem.ToString
+        DataCombo3.Text = DataCombo3.GetItemText(DataCombo3.SelectedItem)
         ' The currency is written to this workstation's temp table (named from NomePc) at once, so
         ' the stored row follows the selection even if no amount is entered.
         EseguiSqlComm("update TempLgg" & NomePc & " set idValuta = " & C_Valuta)

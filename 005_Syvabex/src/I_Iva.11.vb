@@ -240,7 +240,7 @@ Partial Friend Class I_Iva
         Sezionale_Iva = DCSezionale.SelectedValue
 
         'contenuto della DCSezionale uguale al contenuto della DCSezionale selezionato
-        DCSezionale.Text = DCSezionale.SelectedItem.ToString
+        DCSezionale.Text = DCSezionale.GetItemText(DCSezionale.SelectedItem)
 
         'controlla se la variabile Sezionale_Iva(variabile privata) contiene qualcosa
         If Not IsNt(Sezionale_Iva) Then
@@ -472,7 +472,7 @@ Partial Friend Class I_Iva
         ' Nothing selected means no treatment change; C_traiva keeps its value.
         If DCIvaTrattamento.SelectedValue Is Nothing Then Exit Sub
         C_traiva = DCIvaTrattamento.SelectedValue
-        DCIvaTrattamento.Text = DCIvaTrattamento.SelectedItem.ToString
+        DCIvaTrattamento.Text = DCIvaTrattamento.GetItemText(DCIvaTrattamento.SelectedItem)
         Call VisualizzaTrattamentoIva()
 
         If C_traiva = 1 Then

@@ -52,7 +52,7 @@ Partial Friend Class I_Iva
         ' SelectedValue is converted to Double implicitly, so a value that is not numeric raises
         ' here.
         C_Pagamento = ComboBox1.SelectedValue
-        ComboBox1.Text = ComboBox1.SelectedItem.ToString
+        ComboBox1.Text = ComboBox1.GetItemText(ComboBox1.SelectedItem)
         DataFattura.Focus()
     End Sub
 
@@ -154,7 +154,7 @@ Partial Friend Class I_Iva
         On Error Resume Next
         ' C_Badge has to be set before the F_Badge call below, which is passed the new id.
         C_Badge = DcBadge.SelectedValue
-        DcBadge.Text = DcBadge.SelectedItem.ToString
+        DcBadge.Text = DcBadge.GetItemText(DcBadge.SelectedItem)
         N_BadgeExp = F_Badge(C_Badge)
         Ref_Nr.Focus()
 

@@ -347,7 +347,7 @@ Friend Class I_IvaCorrispettivi
         ' After a new project is chosen, both branch lists are reloaded and their texts refreshed
         ' from C_Sede and C_SedeAmm.
         C_Progetto = CDbl(DCProgetto.SelectedValue)
-        DCProgetto.Text = DCProgetto.SelectedItem.ToString
+        DCProgetto.Text = DCProgetto.GetItemText(DCProgetto.SelectedItem)
         If IsNothing.IsNt(C_Progetto) = False Then
             Call CaricaDcSedi()
             DCProgetto.Text = CaricaValore("progetti", "titolobreve", "id", C_Progetto)
@@ -478,7 +478,7 @@ Continua:
 
         End If
         C_Sede = CDbl(DCSede.SelectedValue)
-        DCSede.Text = DCSede.SelectedItem.ToString
+        DCSede.Text = DCSede.GetItemText(DCSede.SelectedItem)
         If IsNothing.IsNt(C_Sede) = False Then
             If UsaSedeAmm() = True Then
                 DCSedeAmm.Focus()
@@ -544,7 +544,7 @@ Continua:
 
         End If
         C_SedeAmm = CDbl(DCSedeAmm.SelectedValue)
-        DCSedeAmm.Text = DCSedeAmm.SelectedItem.ToString
+        DCSedeAmm.Text = DCSedeAmm.GetItemText(DCSedeAmm.SelectedItem)
         If IsNothing.IsNt(C_SedeAmm) = False Then
             DataCorrispettivo.Focus()
         End If
@@ -639,7 +639,7 @@ Continua:
 
         End If
         C_Valuta = CDbl(DCValute.SelectedValue)
-        DCValute.Text = DCValute.SelectedItem.ToString
+        DCValute.Text = DCValute.GetItemText(DCValute.SelectedItem)
         If IsNothing.IsNt(C_Valuta) = False Then
             Eurodepositi.Focus()
         End If
@@ -756,7 +756,7 @@ Continua:
 
         End If
         C_Conto = CDbl(DCBItem.SelectedValue)
-        DCBItem.Text = DCBItem.SelectedItem.ToString
+        DCBItem.Text = DCBItem.GetItemText(DCBItem.SelectedItem)
         If IsNothing.IsNt(C_Conto) = False Then
             DCProgetto.Focus()
         End If
@@ -785,7 +785,7 @@ Continua:
 
         End If
         C_ContoR = CDbl(DCBitem1.SelectedValue)
-        DCBitem1.Text = DCBitem1.SelectedItem.ToString
+        DCBitem1.Text = DCBitem1.GetItemText(DCBitem1.SelectedItem)
         If IsNothing.IsNt(C_ContoR) = False Then
             Descrizione.Focus()
         End If
@@ -876,7 +876,7 @@ Continua:
 
         End If
         C_traiva = CDbl(DCTraiva.SelectedValue)
-        DCTraiva.Text = DCTraiva.SelectedItem.ToString
+        DCTraiva.Text = DCTraiva.GetItemText(DCTraiva.SelectedItem)
         If IsNothing.IsNt(C_traiva) = False Then
             ' The rate and quota shown here are the values Command2 uses to split the total.
             AlIva.Text = FormatNumber(F_AliquotaIva(C_traiva), 2)

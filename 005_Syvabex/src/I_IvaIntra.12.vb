@@ -354,7 +354,7 @@ L0:
 
 
         C_Conto = DCBItem.SelectedValue
-        DCBItem.Text = DCBItem.SelectedItem.ToString
+        DCBItem.Text = DCBItem.GetItemText(DCBItem.SelectedItem)
 
         If IsNt(C_Conto) Then
             Exit Sub

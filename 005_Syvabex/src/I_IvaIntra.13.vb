@@ -29,7 +29,7 @@ Partial Friend Class I_IvaIntra
     Private Sub DcProgetto_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DcProgetto.SelectionChangeCommitted
         If DcProgetto.SelectedValue Is Nothing Then Exit Sub
         C_Progetto = DcProgetto.SelectedValue
-        DcProgetto.Text = DcProgetto.SelectedItem.ToString
+        DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
         C_ProgettoRendiconto = C_Progetto
         If Not IsNothing.IsNt(C_ProgettoRendiconto) And C_ProgettoRendiconto > 10000001 Then
             Me.Cursor = Cursors.Default
@@ -110,7 +110,7 @@ Partial Friend Class I_IvaIntra
         If ComboSede.SelectedValue Is Nothing Then Exit Sub
 
         C_SedeCompetenza = ComboSede.SelectedValue
-        ComboSede.Text = ComboSede.SelectedItem.ToString
+        ComboSede.Text = ComboSede.GetItemText(ComboSede.SelectedItem)
 
         If IsNothing.IsNt(C_SedeAmm) Then
             C_SedeAmm = Id_SedeGlobale
@@ -204,7 +204,7 @@ Partial Friend Class I_IvaIntra
         If ComboSedeAmm.SelectedValue Is Nothing Then Exit Sub
 
         C_SedeAmm = ComboSedeAmm.SelectedValue
-        ComboSedeAmm.Text = ComboSedeAmm.SelectedItem.ToString
+        ComboSedeAmm.Text = ComboSedeAmm.GetItemText(ComboSedeAmm.SelectedItem)
 
         If Not IsNothing.IsNt(C_SedeAmm) Then
             DataCombo2.Focus()
@@ -382,7 +382,7 @@ Partial Friend Class I_IvaIntra
 
         On Error Resume Next
         C_Contatto = DataCombo2.SelectedValue
-        DataCombo2.Text = DataCombo2.SelectedItem.ToString
+        DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
         C_Pagamento = CaricaValore("contatti", "idpagamento", "idcontatto", C_Contatto)
         ComboBox1.Text = CaricaValore("condizionipagamento ", "Descrizione", "Idpagamento", C_Pagamento)
         ComboBox1.Focus()
@@ -429,7 +429,7 @@ Partial Friend Class I_IvaIntra
         If DataCombo3.SelectedValue Is Nothing Then Exit Sub
 
         C_Valuta = DataCombo3.SelectedValue
-        DataCombo3.Text = DataCombo3.SelectedItem.ToString
+        DataCombo3.Text = DataCombo3.GetItemText(DataCombo3.SelectedItem)
         EseguiSqlComm("update TempLgg" & NomePc & " set idValuta = " & C_Valuta)
         If Not IsNothing.IsNt(C_Valuta) Then
             If C_Valuta = 1001 Then

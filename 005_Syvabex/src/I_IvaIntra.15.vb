@@ -137,7 +137,7 @@ Partial Friend Class I_IvaIntra
 
         If DCSezionale.SelectedValue Is Nothing Then Exit Sub
         Sezionale_Iva = DCSezionale.SelectedValue
-        DCSezionale.Text = DCSezionale.SelectedItem.ToString()
+        DCSezionale.Text = DCSezionale.GetItemText(DCSezionale.SelectedItem)
 
         If Not IsNt(Sezionale_Iva) Then
             CaricaDataReg()
@@ -313,7 +313,7 @@ Partial Friend Class I_IvaIntra
     Private Sub DCIvaTrattamento_SelectionChangeCommitted(eventSender As Object, eventArgs As EventArgs) Handles DCIvaTrattamento.SelectionChangeCommitted
         If DCIvaTrattamento.SelectedValue Is Nothing Then Exit Sub
         C_traiva = DCIvaTrattamento.SelectedValue
-        DCIvaTrattamento.Text = DCIvaTrattamento.SelectedItem.ToString()
+        DCIvaTrattamento.Text = DCIvaTrattamento.GetItemText(DCIvaTrattamento.SelectedItem)
 
         VisualizzaTrattamentoIva()
         If C_traiva = 1 Then
@@ -380,7 +380,7 @@ Partial Friend Class I_IvaIntra
     Private Sub ComboBox1_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboBox1.SelectionChangeCommitted
         If ComboBox1.SelectedValue Is Nothing Then Exit Sub
         C_Pagamento = ComboBox1.SelectedValue
-        ComboBox1.Text = ComboBox1.SelectedItem.ToString()
+        ComboBox1.Text = ComboBox1.GetItemText(ComboBox1.SelectedItem)
 
         DataFattura.Focus()
     End Sub

@@ -101,7 +101,7 @@ Friend Class I_Iva_Modifica
         If DCSezionale.SelectedValue Is Nothing Then Exit Sub
 		' The value goes unquoted into the SQL, so it has to be the numeric register id.
 		C_Sezionale_Iva = DCSezionale.SelectedValue
-		DCSezionale.Text = DCSezionale.SelectedItem.ToString
+		DCSezionale.Text = DCSezionale.GetItemText(DCSezionale.SelectedItem)
         If Not IsNothing.IsNt(C_Sezionale_Iva) Then Numero_Ricerca.Focus()
 
     End Sub

@@ -244,7 +244,7 @@ L0:
         End If
 
         C_Conto = DCBItem.SelectedValue
-        DCBItem.Text = DCBItem.SelectedItem.ToString
+        DCBItem.Text = DCBItem.GetItemText(DCBItem.SelectedItem)
         If IsNt(C_Conto) Then
             Exit Sub
         End If

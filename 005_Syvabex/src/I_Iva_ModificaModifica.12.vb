@@ -151,7 +151,7 @@ Partial Friend Class I_Iva_ModificaModifica
         Else
             On Error Resume Next
             C_Contatto = DataCombo2.SelectedValue
-            DataCombo2.Text = DataCombo2.SelectedItem.ToString
+            DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
             'Nel caso di cambio di conto mi aggiorno anche il pagamento se non e' definito
             If IsNt(C_Pagamento) Then
                 C_Pagamento = CaricaValoriControlli.CaricaValore("contatti", "idpagamento", "idcontatto", C_Contatto)
@@ -190,7 +190,7 @@ Partial Friend Class I_Iva_ModificaModifica
     Private Sub DataCombo3_SelectionChangeCommitted(ByVal sender As Object, ByVal e As EventArgs) Handles DataCombo3.SelectionChangeCommitted
         If DataCombo3.SelectedValue Is Nothing Then Exit Sub
         C_Valuta = DataCombo3.SelectedValue
-        DataCombo3.Text = DataCombo3.SelectedItem.ToString
+        DataCombo3.Text = DataCombo3.GetItemText(DataCombo3.SelectedItem)
 
         ' The currency is applied to all rows already in TempLgg & NomePc.
         EseguiSqlComm("update TempLgg" & NomePc & " set idValuta = " & C_Valuta)

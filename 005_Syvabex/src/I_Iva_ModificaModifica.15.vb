@@ -267,7 +267,7 @@ Partial Friend Class I_Iva_ModificaModifica
   Private Sub DCSezionale_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DCSezionale.SelectionChangeCommitted
     If DCSezionale.SelectedValue Is Nothing Then Exit Sub
     Sezionale_Iva = DCSezionale.SelectedValue
-    DCSezionale.Text = DCSezionale.SelectedItem.ToString
+    DCSezionale.Text = DCSezionale.GetItemText(DCSezionale.SelectedItem)
     If IsNt(Sezionale_Iva) = False Then
 
       CaricaDataReg()
@@ -330,7 +330,7 @@ Partial Friend Class I_Iva_ModificaModifica
     If DCIvaTrattamento.SelectedValue Is Nothing Then Exit Sub
 
     C_traiva = DCIvaTrattamento.SelectedValue
-    DCIvaTrattamento.Text = DCIvaTrattamento.SelectedItem.ToString
+    DCIvaTrattamento.Text = DCIvaTrattamento.GetItemText(DCIvaTrattamento.SelectedItem)
     Call VisualizzaTrattamentoIva()
     If C_traiva = 1 Then
       DCBItem.Focus()
@@ -409,7 +409,7 @@ Partial Friend Class I_Iva_ModificaModifica
 
     C_Pagamento = ComboBox1.SelectedValue
 
-    ComboBox1.Text = ComboBox1.SelectedItem.ToString
+    ComboBox1.Text = ComboBox1.GetItemText(ComboBox1.SelectedItem)
     DataFattura.Focus()
   End Sub
   Private Sub I_Iva_ModificaModifica_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated

@@ -90,7 +90,7 @@ Partial Friend Class I_Iva_ModificaModifica
             ' lines below still run.
             On Error Resume Next
             C_Badge = DcBadge.SelectedValue
-            DcBadge.Text = DcBadge.SelectedItem.ToString
+            DcBadge.Text = DcBadge.GetItemText(DcBadge.SelectedItem)
             N_BadgeExp = F_Badge(C_Badge)
             ' After a contact is picked, input moves on to the reference number.
             Ref_Nr.Focus()

@@ -115,7 +115,7 @@ Partial Friend Class I_Iva_ModificaModifica
     Private Sub ComboSede_SelectionChangeCommitted(ByVal sender As Object, ByVal e As EventArgs) Handles ComboSede.SelectionChangeCommitted
         If ComboSede.SelectedValue Is Nothing Then Exit Sub
         C_SedeCompetenza = ComboSede.SelectedValue
-        ComboSede.Text = ComboSede.SelectedItem.ToString
+        ComboSede.Text = ComboSede.GetItemText(ComboSede.SelectedItem)
         SedeScelta()
     End Sub
 
@@ -150,7 +150,7 @@ Partial Friend Class I_Iva_ModificaModifica
     Private Sub ComboSedeAmm_SelectionChangeCommitted(ByVal sender As Object, ByVal e As EventArgs) Handles ComboSedeAmm.SelectionChangeCommitted
         If ComboSedeAmm.SelectedValue Is Nothing Then Exit Sub
         C_SedeAmm = ComboSedeAmm.SelectedValue
-        ComboSedeAmm.Text = ComboSedeAmm.SelectedItem.ToString
+        ComboSedeAmm.Text = ComboSedeAmm.GetItemText(ComboSedeAmm.SelectedItem)
         If IsNt(C_SedeAmm) = False Then DataCombo2.Focus()
     End Sub
 

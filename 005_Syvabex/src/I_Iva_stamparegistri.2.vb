@@ -443,7 +443,7 @@ Partial Friend Class I_Iva_stamparegistri
         If DCSezionale.SelectedValue Is Nothing Then Exit Sub
         C_Sezionale_Iva = DCSezionale.SelectedValue
 
-        DCSezionale.Text = DCSezionale.SelectedItem.ToString()
+        DCSezionale.Text = DCSezionale.GetItemText(DCSezionale.SelectedItem)
         CheckIntra.CheckState = System.Windows.Forms.CheckState.Unchecked
         If Not IsNothing.IsNt(C_Sezionale_Iva) Then
 

@@ -205,7 +205,7 @@ continua:
         ' C_tipo takes the combo's SelectedValue. The load query supplies Tipo next to
         ' descrizione.
         C_tipo = Combo4.SelectedValue
-        Combo4.Text = Combo4.SelectedItem.ToString
+        Combo4.Text = Combo4.GetItemText(Combo4.SelectedItem)
         Aliquota.Focus()
     End Sub
     Private Sub Combo4_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Combo4.Enter

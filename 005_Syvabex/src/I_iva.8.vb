@@ -334,7 +334,7 @@ Errore:
 
         C_Conto = DCBItem.SelectedValue
 
-        DCBItem.Text = DCBItem.SelectedItem.ToString
+        DCBItem.Text = DCBItem.GetItemText(DCBItem.SelectedItem)
 
         If IsNt(C_Conto) Then
             Exit Sub

@@ -123,7 +123,7 @@ Partial Friend Class I_Iva
     Private Sub DcProgetto_SelectionChangeCommitted(ByVal sender As Object, ByVal e As EventArgs) Handles DcProgetto.SelectionChangeCommitted
         If DcProgetto.SelectedValue Is Nothing Then Exit Sub
         C_Progetto = DcProgetto.SelectedValue
-        DcProgetto.Text = DcProgetto.SelectedItem.ToString
+        DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
         'usa progetto per rendicont
         C_ProgettoRendiconto = C_Progetto
         ' Only project ids above 10000001 get office and currency defaults. Lower ids move focus
@@ -183,7 +183,7 @@ Partial Friend Class I_Iva
         If ComboSede.SelectedValue Is Nothing Then Exit Sub
 
         C_SedeCompetenza = ComboSede.SelectedValue
-        ComboSede.Text = ComboSede.SelectedItem.ToString
+        ComboSede.Text = ComboSede.GetItemText(ComboSede.SelectedItem)
         If IsNt(C_SedeAmm) Then
             C_SedeAmm = Id_SedeGlobale
             ComboSedeAmm.Text = CaricaValore("elencosedi", "città", "idsede", C_SedeAmm)
@@ -240,7 +240,7 @@ Partial Friend Class I_Iva
     Private Sub ComboSedeAmm_SelectionChangeCommitted(ByVal sender As Object, ByVal e As EventArgs) Handles ComboSedeAmm.SelectionChangeCommitted
         If ComboSedeAmm.SelectedValue Is Nothing Then Exit Sub
         C_SedeAmm = ComboSedeAmm.SelectedValue
-        ComboSedeAmm.Text = ComboSedeAmm.SelectedItem.ToString
+        ComboSedeAmm.Text = ComboSedeAmm.GetItemText(ComboSedeAmm.SelectedItem)
         If IsNt(C_SedeAmm) = False Then
             DataCombo2.Focus()
         End If
@@ -388,7 +388,7 @@ Partial Friend Class I_Iva
         If DataCombo2.SelectedValue Is Nothing Then Exit Sub
         On Error Resume Next
         C_Contatto = DataCombo2.SelectedValue
-        DataCombo2.Text = DataCombo2.SelectedItem.ToString
+        DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
 
         ' Payment terms default from the chosen contact's record.
         C_Pagamento = CaricaValore("contatti", "idpagamento", "idcontatto", C_Contatto)

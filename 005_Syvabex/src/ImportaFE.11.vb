@@ -385,7 +385,7 @@ Errore:
 
         If DataTipoAnagr.SelectedValue Is Nothing Then Exit Sub
         C_Tipo_Contatto = DataTipoAnagr.SelectedValue
-        DataTipoAnagr.Text = DataTipoAnagr.SelectedItem.ToString
+        DataTipoAnagr.Text = DataTipoAnagr.GetItemText(DataTipoAnagr.SelectedItem)
 
 
 
@@ -503,7 +503,7 @@ Errore:
     Private Sub DataPagamto_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles DataPagamto.SelectionChangeCommitted
         If DataPagamto.SelectedValue Is Nothing Then Exit Sub
         C_Pagamento = DataPagamto.SelectedValue
-        DataPagamto.Text = DataPagamto.SelectedItem.ToString
+        DataPagamto.Text = DataPagamto.GetItemText(DataPagamto.SelectedItem)
 
 
         DataTipoAnagr.Focus()

@@ -97,7 +97,7 @@ Partial Public Class ImportaFE
         If DcConto.SelectedValue Is Nothing Then Exit Sub
         On Error Resume Next
         C_ContattoPag = CDbl(DcConto.SelectedValue)
-        DcConto.Text = DcConto.SelectedItem.ToString
+        DcConto.Text = DcConto.GetItemText(DcConto.SelectedItem)
         Button2.Focus()
     End Sub
     Private Sub DCConto_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DcConto.Enter
@@ -169,7 +169,7 @@ Partial Public Class ImportaFE
     Private Sub DCBitem_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DCBItem.SelectionChangeCommitted
         If DCBItem.SelectedValue Is Nothing Then Exit Sub
         C_contoPag = CDbl(DCBItem.SelectedValue)
-        DCBItem.Text = DCBItem.SelectedItem.ToString
+        DCBItem.Text = DCBItem.GetItemText(DCBItem.SelectedItem)
 
         If IsNt(C_contoPag) Then
             DataPag.Focus()

@@ -163,7 +163,7 @@ Errore:
         If DCProgetti.SelectedValue Is Nothing Then Exit Sub
 
         C_ProgettoR = DCProgetti.SelectedValue
-        DCProgetti.Text = DCProgetti.SelectedItem.ToString
+        DCProgetti.Text = DCProgetti.GetItemText(DCProgetti.SelectedItem)
         C_SedeComp = Sede_progetto(C_ProgettoR)
 
         ' The administrative site defaults to the global site only while unset, so an earlier
@@ -264,7 +264,7 @@ Errore:
         If ComboSede.SelectedValue Is Nothing Then Exit Sub
 
         C_SedeComp = ComboSede.SelectedValue
-        ComboSede.Text = ComboSede.SelectedItem.ToString
+        ComboSede.Text = ComboSede.GetItemText(ComboSede.SelectedItem)
         If IsNt(C_SedeAmm) = True Then
             C_SedeAmm = Id_SedeGlobale
             ComboSedeAmm.Text = CaricaValore("elencosedi", "città", "idsede", C_SedeAmm)
@@ -326,7 +326,7 @@ Errore:
 
         If ComboSedeAmm.SelectedValue Is Nothing Then Exit Sub
         C_SedeAmm = ComboSedeAmm.SelectedValue
-        ComboSedeAmm.Text = ComboSedeAmm.SelectedItem.ToString
+        ComboSedeAmm.Text = ComboSedeAmm.GetItemText(ComboSedeAmm.SelectedItem)
 
         ' Focus moves on only when a site id was actually set.
         If Not IsNt(C_SedeAmm) Then Data.Focus()

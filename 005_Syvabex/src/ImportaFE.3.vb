@@ -88,7 +88,7 @@ FineMenu:
 		End If
 		On Error Resume Next
 		C_Contatto = DcContatti.SelectedValue
-		DcContatti.Text = DcContatti.SelectedItem.ToString
+		DcContatti.Text = DcContatti.GetItemText(DcContatti.SelectedItem)
 		VisualizzaAnagrafica()
         ' Here a duplicate invoice only produces a warning. The posting step stops on the same
         ' check.

@@ -59,7 +59,7 @@ Partial Public Class ImportaFEIVA_ACQ
             Exit Sub
         End If
         C_Pagamento = DataPagamto.SelectedValue
-        DataPagamto.Text = DataPagamto.SelectedItem.ToString
+        DataPagamto.Text = DataPagamto.GetItemText(DataPagamto.SelectedItem)
         If Not IsNothing.IsNt(C_Pagamento) Then
             ' The chosen terms are saved only to the row with ID = 1 of the FE_Temp table named
             ' with the NomePc suffix. If that row is missing, nothing is saved and no error is
@@ -177,7 +177,7 @@ Partial Public Class ImportaFEIVA_ACQ
         End If
         On Error Resume Next
         C_ContattoPag = DcConto.SelectedValue
-        DcConto.Text = DcConto.SelectedItem.ToString
+        DcConto.Text = DcConto.GetItemText(DcConto.SelectedItem)
         Button2.Focus()
     End Sub
     Private Sub DCConto_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DcConto.Enter
@@ -267,7 +267,7 @@ Partial Public Class ImportaFEIVA_ACQ
             Exit Sub
         End If
         C_contoPag = DCBItem.SelectedValue
-        DCBItem.Text = DCBItem.SelectedItem.ToString
+        DCBItem.Text = DCBItem.GetItemText(DCBItem.SelectedItem)
         If IsNothing.IsNt(C_contoPag) Then
             DataPag.Focus()
             Exit Sub

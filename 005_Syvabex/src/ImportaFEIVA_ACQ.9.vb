@@ -346,7 +346,7 @@ errori:
             Exit Sub
         End If
         Sezionale_Iva = DCSezionale.SelectedValue
-        DCSezionale.Text = DCSezionale.SelectedItem.ToString()
+        DCSezionale.Text = DCSezionale.GetItemText(DCSezionale.SelectedItem)
 
         If IsNt(Sezionale_Iva) = False Then
             CaricaDataReg()

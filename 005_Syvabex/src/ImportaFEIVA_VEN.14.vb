@@ -6,7 +6,7 @@ Partial Public Class ImportaFEIVA_VEN
     Private Sub DCProgetti_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DCProgetti.SelectionChangeCommitted
         If DCProgetti.SelectedValue Is System.DBNull.Value Then Exit Sub
         C_ProgettoR = DCProgetti.SelectedValue
-        DCProgetti.Text = DCProgetti.SelectedItem.ToString
+        DCProgetti.Text = DCProgetti.GetItemText(DCProgetti.SelectedItem)
         C_SedeComp = Funzioni.Sede_progetto(C_ProgettoR)
         ' With no administrative site chosen, the global site is the default.
         If IsNt(C_SedeAmm) Then C_SedeAmm = Identificasede.Id_SedeGlobale
@@ -97,7 +97,7 @@ Partial Public Class ImportaFEIVA_VEN
     Private Sub ComboSede_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboSede.SelectionChangeCommitted
         If ComboSede.SelectedValue Is System.DBNull.Value Then Exit Sub
         C_SedeComp = ComboSede.SelectedValue
-        ComboSede.Text = ComboSede.SelectedItem.ToString
+        ComboSede.Text = ComboSede.GetItemText(ComboSede.SelectedItem)
         ' In a single-line If, the statements after the colon also run only when C_SedeAmm is
         ' unset.
         If IsNt(C_SedeAmm) Then C_SedeAmm = Identificasede.Id_SedeGlobale : ComboSedeAmm.Text = CaricaValore("elencosedi", "città", "idsede", C_SedeAmm)
@@ -175,7 +175,7 @@ Partial Public Class ImportaFEIVA_VEN
     Private Sub ComboSedeAmm_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboSedeAmm.SelectionChangeCommitted
         If ComboSedeAmm.SelectedValue Is Nothing Then Exit Sub
         C_SedeAmm = ComboSedeAmm.SelectedValue
-        ComboSedeAmm.Text = ComboSedeAmm.SelectedItem.ToString
+        ComboSedeAmm.Text = ComboSedeAmm.GetItemText(ComboSedeAmm.SelectedItem)
         If Not IsNt(C_SedeAmm) Then Data.Focus()
     End Sub
 
@@ -271,7 +271,7 @@ Partial Public Class ImportaFEIVA_VEN
         End If
         On Error Resume Next
         C_Contatto = DcContatti.SelectedValue
-        DcContatti.Text = DcContatti.SelectedItem.ToString
+        DcContatti.Text = DcContatti.GetItemText(DcContatti.SelectedItem)
 
         VisualizzaAnagrafica()
 
@@ -360,7 +360,7 @@ Partial Public Class ImportaFEIVA_VEN
         If DataTipoAnagr.BackColor = System.Drawing.ColorTranslator.FromOle(&HC0FFFF) Then Exit Sub
         If DataTipoAnagr.SelectedValue Is System.DBNull.Value Then Exit Sub
         C_Tipo_Contatto = DataTipoAnagr.SelectedValue
-        DataTipoAnagr.Text = DataTipoAnagr.SelectedItem.ToString
+        DataTipoAnagr.Text = DataTipoAnagr.GetItemText(DataTipoAnagr.SelectedItem)
         ' The item text is replaced by the description looked up from the id.
         DataTipoAnagr.Text = CaricaValore("tipoanagrafica", "TipoAnagrafe", "IdTipoAnagrafica", C_Tipo_Contatto)
         Command9.Focus()

@@ -71,7 +71,7 @@ Partial Public Class ImportaFEIVA_VEN
 		' With no bound value, the previous payment id and the temp table row stay unchanged.
 		If DataPagamto.SelectedValue Is Nothing Then Exit Sub
 		C_Pagamento = DataPagamto.SelectedValue
-		DataPagamto.Text = DataPagamto.SelectedItem.ToString
+		DataPagamto.Text = DataPagamto.GetItemText(DataPagamto.SelectedItem)
 		
 		If Not IsNt(C_Pagamento) Then
 			
@@ -212,7 +212,7 @@ Partial Public Class ImportaFEIVA_VEN
 		Else
 			On Error Resume Next
 			C_ContattoPag = DcConto.SelectedValue
-			DcConto.Text = CStr(DcConto.SelectedItem.ToString)
+			DcConto.Text = CStr(DcConto.GetItemText(DcConto.SelectedItem))
 			Button2.Focus()
 		End If
 	End Sub
@@ -312,7 +312,7 @@ Partial Public Class ImportaFEIVA_VEN
 		Else
 			
 			C_contoPag = DCBItem.SelectedValue
-			DCBItem.Text = DCBItem.SelectedItem.ToString
+			DCBItem.Text = DCBItem.GetItemText(DCBItem.SelectedItem)
 			
 			If IsNt(C_contoPag) Then
 				DataPag.Focus()

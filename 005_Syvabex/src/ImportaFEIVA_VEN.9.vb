@@ -341,7 +341,7 @@ Errore:
         ' No selection means nothing is changed.
         If DCSezionale.SelectedValue Is Nothing Then Exit Sub
         Sezionale_Iva = DCSezionale.SelectedValue
-        DCSezionale.Text = DCSezionale.SelectedItem.ToString
+        DCSezionale.Text = DCSezionale.GetItemText(DCSezionale.SelectedItem)
         If Not IsNothing.IsNt(Sezionale_Iva) Then
             CaricaDataReg()
             ' If the chosen date precedes C_DataDef, it moves to the first day of the month after

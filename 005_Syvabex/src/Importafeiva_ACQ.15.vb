@@ -5,7 +5,7 @@ Partial Public Class ImportaFEIVA_ACQ
     Private Sub DCProgetti_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DCProgetti.SelectionChangeCommitted
         If DCProgetti.SelectedValue Is Nothing Then Exit Sub
         C_ProgettoR = DCProgetti.SelectedValue
-        DCProgetti.Text = DCProgetti.SelectedItem.ToString
+        DCProgetti.Text = DCProgetti.GetItemText(DCProgetti.SelectedItem)
         C_SedeComp = Funzioni.Sede_progetto(C_ProgettoR)
 
         'e la sede amministrativa
@@ -93,7 +93,7 @@ Partial Public Class ImportaFEIVA_ACQ
     Private Sub ComboSede_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboSede.SelectionChangeCommitted
         If ComboSede.SelectedValue Is Nothing Then Exit Sub
         C_SedeComp = ComboSede.SelectedValue
-        ComboSede.Text = ComboSede.SelectedItem.ToString
+        ComboSede.Text = ComboSede.GetItemText(ComboSede.SelectedItem)
         If IsNt(C_SedeAmm) Then
             C_SedeAmm = Id_SedeGlobale
             ComboSedeAmm.Text = CaricaValore("elencosedi", "città", "idsede", C_SedeAmm)
@@ -172,7 +172,7 @@ Partial Public Class ImportaFEIVA_ACQ
     Private Sub ComboSedeAmm_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboSedeAmm.SelectionChangeCommitted
         If ComboSedeAmm.SelectedValue Is Nothing Then Exit Sub
         C_SedeAmm = CDbl(ComboSedeAmm.SelectedValue)
-        ComboSedeAmm.Text = ComboSedeAmm.SelectedItem.ToString
+        ComboSedeAmm.Text = ComboSedeAmm.GetItemText(ComboSedeAmm.SelectedItem)
         If Not IsNt(C_SedeAmm) Then
             Data.Focus()
         End If
@@ -272,7 +272,7 @@ Partial Public Class ImportaFEIVA_ACQ
         ' and focus can reach Button2 without a warning.
         On Error Resume Next
         C_Contatto = DcContatti.SelectedValue
-        DcContatti.Text = DcContatti.SelectedItem.ToString
+        DcContatti.Text = DcContatti.GetItemText(DcContatti.SelectedItem)
         Call VisualizzaAnagrafica()
         With rrcd1
             ' An invoice counts as already recorded when a Partitadoppia row has the same contact,
@@ -362,7 +362,7 @@ Partial Public Class ImportaFEIVA_ACQ
             Exit Sub
         Else
             C_Tipo_Contatto = CDbl(DataTipoAnagr.SelectedValue)
-            DataTipoAnagr.Text = DataTipoAnagr.SelectedItem.ToString
+            DataTipoAnagr.Text = DataTipoAnagr.GetItemText(DataTipoAnagr.SelectedItem)
             ' This overwrites the text set on the line above with the stored TipoAnagrafe value.
             DataTipoAnagr.Text = CaricaValore("tipoanagrafica", "TipoAnagrafe", "IdTipoAnagrafica", C_Tipo_Contatto)
             Command9.Focus()

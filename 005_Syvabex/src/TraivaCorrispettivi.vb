@@ -58,7 +58,7 @@ Friend Class TraivaCorrispettivi
 		If DCTraiva.SelectedValue Is Nothing Then Exit Sub
 		
 		C_traiva = DCTraiva.SelectedValue
-		DCTraiva.Text = DCTraiva.SelectedItem.ToString
+		DCTraiva.Text = DCTraiva.GetItemText(DCTraiva.SelectedItem)
 		' The choice is saved only when IsNt(C_traiva) is False.
 		If Not IsNt(C_traiva) Then
 			DCTraiva.Text = CaricaValore("IvaTrattamento",  "descrizione", "idautonumber",  C_traiva)

@@ -277,7 +277,7 @@ Exit_:
         ' Returns before CDbl when nothing is selected, so a null value is never converted.
         If DataConti.SelectedValue Is Nothing Then Return
         C_IdGruppo = CDbl(DataConti.SelectedValue)
-        DataConti.Text = DataConti.SelectedItem.ToString
+        DataConti.Text = DataConti.GetItemText(DataConti.SelectedItem)
         IBAN.Focus()
     End Sub
     Private Sub CaricaPConti()
@@ -375,7 +375,7 @@ Exit_:
     Private Sub DataPagamto_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataPagamto.SelectionChangeCommitted
         If DataPagamto.SelectedValue Is Nothing Then Return
         C_Pagamento = CDbl(DataPagamto.SelectedValue)
-        DataPagamto.Text = DataPagamto.SelectedItem.ToString
+        DataPagamto.Text = DataPagamto.GetItemText(DataPagamto.SelectedItem)
         DataChiusura.Focus()
     End Sub
     Private Sub CaricaCondiPagamento()

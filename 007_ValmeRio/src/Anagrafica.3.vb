@@ -296,7 +296,7 @@ Partial Friend Class Anagrafica
         If DataSede.SelectedValue Is Nothing Then Exit Sub
         ' This branch id is the value written to idsede on save.
         C_Sede = DataSede.SelectedValue
-        DataSede.Text = DataSede.SelectedItem.ToString
+        DataSede.Text = DataSede.GetItemText(DataSede.SelectedItem)
         On Error Resume Next
         Indirizzo.Focus()
 
@@ -390,7 +390,7 @@ Partial Friend Class Anagrafica
         If DataCombo2.SelectedValue Is Nothing Then Exit Sub
 
         C_Stato = DataCombo2.SelectedValue
-        DataCombo2.Text = DataCombo2.SelectedItem.ToString
+        DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
         telefonoufficio.Focus()
 
     End Sub

@@ -384,7 +384,7 @@ errorehandler:
         ' A committed selection with no value leaves C_tipo_contatto unchanged.
         If DataTipoAnagr.SelectedValue Is Nothing Then Exit Sub
         C_tipo_contatto = DataTipoAnagr.SelectedValue
-        DataTipoAnagr.Text = DataTipoAnagr.SelectedItem.ToString
+        DataTipoAnagr.Text = DataTipoAnagr.GetItemText(DataTipoAnagr.SelectedItem)
         DataChiusura.Focus()
     End Sub
 End Class

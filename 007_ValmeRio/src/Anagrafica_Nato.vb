@@ -86,7 +86,7 @@ Friend Class Anagrafica_Nato
         End If
 
         C_Id = DataCombo1.SelectedValue
-        DataCombo1.Text = DataCombo1.SelectedItem.ToString
+        DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem)
         statooprovincia.Focus()
     End Sub
 

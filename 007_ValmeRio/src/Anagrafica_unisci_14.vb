@@ -285,7 +285,7 @@ Errori:
 	Private Sub DataCombo1_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataCombo1.SelectionChangeCommitted
 		If DataCombo1.SelectedValue Is Nothing Then Exit Sub
 		C_Tipoanagrafica = DataCombo1.SelectedValue
-		DataCombo1.Text = DataCombo1.SelectedItem.ToString
+		DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem)
 		Cursor = System.Windows.Forms.Cursors.AppStarting
         Ridimensiona()
         Nome.Focus()
@@ -399,7 +399,7 @@ Errori:
 		If DCContatti.SelectedValue Is Nothing Then Exit Sub
 		' C_fornitore is the merge target used by Command1. A value of 0 leaves focus here.
 		C_fornitore = DCContatti.SelectedValue
-		DCContatti.Text = DCContatti.SelectedItem.ToString
+		DCContatti.Text = DCContatti.GetItemText(DCContatti.SelectedItem)
 		If C_fornitore = 0 Then Exit Sub
 		Command1.Focus()
 	End Sub
@@ -431,7 +431,7 @@ Errori:
 	Private Sub DataCombo2_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataCombo2.SelectionChangeCommitted
 		If DataCombo2.SelectedValue Is Nothing Then Exit Sub
 		C_Stato = DataCombo2.SelectedValue
-		DataCombo2.Text = DataCombo2.SelectedItem.ToString
+		DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
 		Ridimensiona()
 	End Sub
 	Private Sub Anagrafica_unisci_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load

@@ -287,7 +287,7 @@ Friend Class AreeGeografiche
 	Private Sub DataArea_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As EventArgs) Handles DataArea.SelectionChangeCommitted
         If DataArea.SelectedValue Is Nothing Then Exit Sub
         C_Area = CDbl(DataArea.SelectedValue)
-        DataArea.Text = DataArea.SelectedItem.ToString()
+        DataArea.Text = DataArea.GetItemText(DataArea.SelectedItem)
 		DataSede2.Focus()
 
 	End Sub
@@ -356,7 +356,7 @@ Friend Class AreeGeografiche
 	Private Sub DataSede2_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As EventArgs) Handles DataSede2.SelectionChangeCommitted
 		If DataSede2.SelectedValue Is Nothing Then Exit Sub
 		C_SedeP = CDbl(DataSede2.SelectedValue)
-        DataSede2.Text = DataSede2.SelectedItem.ToString()
+        DataSede2.Text = DataSede2.GetItemText(DataSede2.SelectedItem)
         If Not IsNt(C_SedeP) Then
             DataSede2.Text = CaricaValore("elencosedi", "città", "idsede", C_SedeP)
             DataSede3.Focus()
@@ -386,7 +386,7 @@ Friend Class AreeGeografiche
 	Private Sub DataSede3_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As EventArgs) Handles DataSede3.SelectionChangeCommitted
 		If DataSede3.SelectedValue Is Nothing Then Exit Sub
 		C_Sede = CDbl(DataSede3.SelectedValue)
-        DataSede3.Text = DataSede3.SelectedItem.ToString()
+        DataSede3.Text = DataSede3.GetItemText(DataSede3.SelectedItem)
         ' Picking a branch saves at once, but only when an area name is filled in.
         If Not IsNt(DataArea.Text) And DataArea.Text <> "" Then
             Salvataggio()

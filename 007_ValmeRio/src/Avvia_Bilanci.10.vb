@@ -371,7 +371,7 @@ L0:
 
         Else
             C_Progetto = DataProgetto.SelectedValue
-            DataProgetto.Text = DataProgetto.SelectedItem.ToString
+            DataProgetto.Text = DataProgetto.GetItemText(DataProgetto.SelectedItem)
 
             If Not IsNothing.IsNt(C_Progetto) Then
                 ' The office text is refreshed from C_Sede after CaricaSedi runs.

@@ -47,7 +47,7 @@ PROVADIDATA2:
     Private Sub DataSede_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataSede.SelectionChangeCommitted
         If DataSede.SelectedValue Is Nothing Then Exit Sub
         C_Sede = Me.DataSede.SelectedValue
-        DataSede.Text = DataSede.SelectedItem.ToString
+        DataSede.Text = DataSede.GetItemText(DataSede.SelectedItem)
 
         If IsNt(C_Sede) = False Then
             Me.Command73.Focus()
@@ -140,7 +140,7 @@ PROVADIDATA2:
 
         If DcAreaBil.SelectedValue Is Nothing Then Exit Sub
         Id_Area = Me.DcAreaBil.SelectedValue
-        DcAreaBil.Text = DcAreaBil.SelectedItem.ToString
+        DcAreaBil.Text = DcAreaBil.GetItemText(DcAreaBil.SelectedItem)
 
     End Sub
 

@@ -12,7 +12,7 @@ Partial Friend Class Avvia_Bilanci
         C_Stato = DCStato.SelectedValue
         ' The item text is shown first and replaced with the lookup by IdStato when C_Stato is
         ' set.
-        DCStato.Text = DCStato.SelectedItem.ToString
+        DCStato.Text = DCStato.GetItemText(DCStato.SelectedItem)
         If IsNothing.isNt(C_Stato) Then Exit Sub
 
         DCStato.Text = CaricaValoriControlli.CaricaValore("stati", "DescStato", "IdStato", C_Stato)
@@ -76,7 +76,7 @@ Partial Friend Class Avvia_Bilanci
 
         '*******************************
         C_Donor = DCDonor.SelectedValue
-        DCDonor.Text = DCDonor.SelectedItem.ToString
+        DCDonor.Text = DCDonor.GetItemText(DCDonor.SelectedItem)
         '********************************************
     End Sub
 

@@ -336,7 +336,7 @@ L0:
 		On Error Resume Next
 		
 		Id_Valuta = DCValute.SelectedValue
-		DCValute.Text = DCValute.SelectedItem.ToString
+		DCValute.Text = DCValute.GetItemText(DCValute.SelectedItem)
 		
 		
 		' Euro amounts are copied into the local columns with rate 1. Scope is the first set of

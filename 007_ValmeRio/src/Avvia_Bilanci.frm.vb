@@ -490,7 +490,7 @@ errori:
         ' With nothing selected, C_Coord keeps its previous value.
         If DCCoord.SelectedValue Is Nothing Then Exit Sub
         C_Coord = DCCoord.SelectedValue
-        DCCoord.Text = DCCoord.SelectedItem.ToString
+        DCCoord.Text = DCCoord.GetItemText(DCCoord.SelectedItem)
         DataSede.Focus()
 
     End Sub

@@ -168,7 +168,7 @@ ByVal Server_Name As String, ByVal NomedataB As String) As Boolean
 
 		Id_Azienda = DataAzienda.SelectedValue
 
-		DataAzienda.Text = DataAzienda.SelectedItem.ToString
+		DataAzienda.Text = DataAzienda.GetItemText(DataAzienda.SelectedItem)
 
 		CmdClose.Focus()
 

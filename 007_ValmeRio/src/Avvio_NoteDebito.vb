@@ -191,7 +191,7 @@ Partial Friend Class Avvio_NoteDebito
         If DataCombo3.SelectedValue Is Nothing Then Exit Sub
         Id_Progetto = 0
         Id_Progetto = DataCombo3.SelectedValue
-        DataCombo3.Text = DataCombo3.SelectedItem.ToString
+        DataCombo3.Text = DataCombo3.GetItemText(DataCombo3.SelectedItem)
 
         ' Focus moves to manual debit note entry, the usual next step once a project is chosen.
         Command8.Focus()

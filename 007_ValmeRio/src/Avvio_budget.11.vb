@@ -244,7 +244,7 @@ Errore:
     Private Sub DCSede_SelectionChangeCommitted(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DCSede.SelectionChangeCommitted
         If DCSede.SelectedValue Is Nothing Then Exit Sub
         C_Sede = DCSede.SelectedValue
-        DCSede.Text = DCSede.SelectedItem.ToString
+        DCSede.Text = DCSede.GetItemText(DCSede.SelectedItem)
 
     End Sub
 

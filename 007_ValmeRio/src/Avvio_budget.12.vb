@@ -344,7 +344,7 @@ Bye:
         ' The kept account's report code and project, read below, restrict the list DcMove_Enter
         ' offers.
         C_ContoKeep = DcKeep.SelectedValue
-        DcKeep.Text = DcKeep.SelectedItem.ToString
+        DcKeep.Text = DcKeep.GetItemText(DcKeep.SelectedItem)
         If IsNt(C_ContoKeep) Then
             MsgBox(S_NonCompleto, vbCritical)
             Exit Sub
@@ -433,7 +433,7 @@ Bye:
         End If
         On Error Resume Next
         C_ContoMove = DcMove.SelectedValue
-        DcMove.Text = DcMove.SelectedItem.ToString
+        DcMove.Text = DcMove.GetItemText(DcMove.SelectedItem)
         If IsNt(C_ContoMove) Then
             MsgBox(S_NonCompleto, vbCritical)
             Exit Sub

@@ -211,7 +211,7 @@ asd:
         ' Nothing is selected, so the current project stays as it is.
         If com.SelectedValue Is Nothing Then Exit Sub
         Id_Progetto = com.SelectedValue
-        com.Text = com.SelectedItem.ToString
+        com.Text = com.GetItemText(com.SelectedItem)
         ComBudget1.Focus()
 
     End Sub

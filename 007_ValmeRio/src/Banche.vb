@@ -214,7 +214,7 @@ Friend Class Banche
 	Private Sub DataCombo1_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DataCombo1.SelectionChangeCommitted
 		If DataCombo1.SelectedValue Is Nothing Then Exit Sub
 		C_Conto = DataCombo1.SelectedValue
-		DataCombo1.Text = DataCombo1.SelectedItem.ToString
+		DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem)
         Ridimensiona()
         Banca.Focus()
     End Sub
@@ -237,7 +237,7 @@ Friend Class Banche
 	Private Sub DataCombo2_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DataCombo2.SelectionChangeCommitted
 		If DataCombo2.SelectedValue Is Nothing Then Exit Sub
 		C_Progetto = DataCombo2.SelectedValue
-		DataCombo2.Text = DataCombo2.SelectedItem.ToString
+		DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
         DataCombo3.Focus()
     End Sub
 	
@@ -266,7 +266,7 @@ Friend Class Banche
 	Private Sub DataCombo3_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DataCombo3.SelectionChangeCommitted
 		If DataCombo3.SelectedValue Is Nothing Then Exit Sub
 		C_Sede = DataCombo3.SelectedValue
-		DataCombo3.Text = DataCombo3.SelectedItem.ToString
+		DataCombo3.Text = DataCombo3.GetItemText(DataCombo3.SelectedItem)
 		DataCombo4.Focus()
 	End Sub
 	
@@ -313,7 +313,7 @@ Friend Class Banche
     Private Sub DataCombo4_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DataCombo4.SelectionChangeCommitted
 		If DataCombo4.SelectedValue Is Nothing Then Exit Sub
 		C_Valuta = DataCombo4.SelectedValue
-		DataCombo4.Text = DataCombo4.SelectedItem.ToString
+		DataCombo4.Text = DataCombo4.GetItemText(DataCombo4.SelectedItem)
 
         ' Picking a currency saves at once when currency, account and site are all set. The form
         ' is then cleared and the grid reloads unfiltered.

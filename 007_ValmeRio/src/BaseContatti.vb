@@ -171,7 +171,7 @@ resume_no:
             ' This is the only place an account is taken from the list. Typed text alone leaves
             ' C_Conto unchanged.
             C_Conto = DataCombo3.SelectedValue
-            DataCombo3.Text = DataCombo3.SelectedItem.ToString
+            DataCombo3.Text = DataCombo3.GetItemText(DataCombo3.SelectedItem)
             Command2.Focus()
         End If
 click_err:

@@ -217,7 +217,7 @@ Partial Friend Class BustePagaHQ
         End If
 
         C_Conto = BPNDCBItem.SelectedValue
-        BPNDCBItem.Text = BPNDCBItem.SelectedItem.ToString
+        BPNDCBItem.Text = BPNDCBItem.GetItemText(BPNDCBItem.SelectedItem)
 
         If IsNothing.IsNt(C_Conto) Then
             Exit Sub
@@ -385,7 +385,7 @@ Partial Friend Class BustePagaHQ
             Exit Sub
         End If
         C_ProgettoRendiconto = BPNDcProgetto.SelectedValue
-        BPNDcProgetto.Text = BPNDcProgetto.SelectedItem.ToString
+        BPNDcProgetto.Text = BPNDcProgetto.GetItemText(BPNDcProgetto.SelectedItem)
 
         If CheckLoco.Checked = True Then
             ' A state of 1 counts as unset, so a 1 left by the non-Loco branch is replaced by the

@@ -100,7 +100,7 @@ Partial Class BustePagaHQ
             Exit Sub
         End If
         C_Stato = DcStati.SelectedValue
-        DcStati.Text = DcStati.SelectedItem.ToString
+        DcStati.Text = DcStati.GetItemText(DcStati.SelectedItem)
         If Not IsNt(C_ProgettoRendiconto) And C_ProgettoRendiconto > 10000001 Then
             If Funzioni.UsaSedeAmm Then
                 BPNField.Focus()
@@ -152,7 +152,7 @@ Partial Class BustePagaHQ
             Exit Sub
         End If
         VariabiliComuni.C_SedeCompetenza = BPNComboSede.SelectedValue
-        BPNComboSede.Text = BPNComboSede.SelectedItem.ToString
+        BPNComboSede.Text = BPNComboSede.GetItemText(BPNComboSede.SelectedItem)
 
         ' Unlike the project Leave handler, a value of 1 is not treated as unset here.
         If IsNt(C_SedeAmm) Then
@@ -249,7 +249,7 @@ Partial Class BustePagaHQ
         End If
         C_SedeAmm = BPNField.SelectedValue
 
-        BPNField.Text = BPNField.SelectedItem.ToString
+        BPNField.Text = BPNField.GetItemText(BPNField.SelectedItem)
 
         On Error Resume Next
 

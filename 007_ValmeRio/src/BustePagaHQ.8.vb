@@ -260,7 +260,7 @@ Partial Friend Class BustePagaHQ
         If BPNDipendente.SelectedValue Is Nothing Then Exit Sub
         On Error Resume Next
         C_Contatto = CDbl(BPNDipendente.SelectedValue)
-        BPNDipendente.Text = BPNDipendente.SelectedItem.ToString()
+        BPNDipendente.Text = BPNDipendente.GetItemText(BPNDipendente.SelectedItem)
 
         C_TipoAnagrafica = F_IdTipoAnagrafica(C_Contatto)
         ' Only rows with IdTipoR = 0 get the employee id. Other rows keep theirs.
@@ -328,7 +328,7 @@ Partial Friend Class BustePagaHQ
         On Error GoTo ERR_Renamed
 
         C_Valuta = CDbl(BPNDcValuta.SelectedValue)
-        BPNDcValuta.Text = BPNDcValuta.SelectedItem.ToString()
+        BPNDcValuta.Text = BPNDcValuta.GetItemText(BPNDcValuta.SelectedItem)
         ' There is no where clause, so every row of the working table gets the new currency.
         cn.Execute("update TempLggBusta" & NomePc & " set idValuta = " & C_Valuta)
 

@@ -43,7 +43,7 @@ Partial Friend Class BustePagaHQ
         C_Creditore = 0
         If CheckFC.CheckState = System.Windows.Forms.CheckState.Checked Then
             C_Creditore = DcCreditore.SelectedValue
-            DcCreditore.Text = DcCreditore.SelectedItem.ToString
+            DcCreditore.Text = DcCreditore.GetItemText(DcCreditore.SelectedItem)
             C_Conto = F_IdContoContatti(C_Creditore)
             BPNDCBItem.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_Conto)
             If IsNt(C_riga) = False Then

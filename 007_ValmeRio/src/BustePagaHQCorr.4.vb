@@ -222,7 +222,7 @@ Partial Friend Class BustePagaHQCorr
         End If
 
         C_Conto = CDbl(BPNDCBItem.SelectedValue)
-        BPNDCBItem.Text = BPNDCBItem.SelectedItem.ToString
+        BPNDCBItem.Text = BPNDCBItem.GetItemText(BPNDCBItem.SelectedItem)
 
         ' An account id that IsNt rejects stops here, so nothing is written to the line.
         If IsNt(C_Conto) = True Then Exit Sub
@@ -372,7 +372,7 @@ Partial Friend Class BustePagaHQCorr
         End If
         ' The project id chosen here sets which accounts the F8 search offers.
         C_ProgettoRendiconto = CDbl(BPNDcProgetto.SelectedValue)
-        BPNDcProgetto.Text = BPNDcProgetto.SelectedItem.ToString
+        BPNDcProgetto.Text = BPNDcProgetto.GetItemText(BPNDcProgetto.SelectedItem)
 
         ' With CheckLoco checked, an existing state other than 1 is kept. Otherwise the state is
         ' taken from the competent seat, and the user confirms it in DcStati.

@@ -102,7 +102,7 @@ Partial Class BustePagaHQCorr
         If DcStati.SelectedValue Is Nothing Then Exit Sub
 
         C_Stato = DcStati.SelectedValue
-        DcStati.Text = DcStati.SelectedItem.ToString
+        DcStati.Text = DcStati.GetItemText(DcStati.SelectedItem)
         If Not IsNothing.IsNt(C_ProgettoRendiconto) And C_ProgettoRendiconto > 10000001 Then
             If UsaSedeAmm() = True Then
                 BPNField.Focus()
@@ -163,7 +163,7 @@ Partial Class BustePagaHQCorr
 		
 		End If
 		C_SedeCompetenza = BPNComboSede.SelectedValue
-		Me.BPNComboSede.Text = BPNComboSede.SelectedItem.ToString
+		Me.BPNComboSede.Text = BPNComboSede.GetItemText(BPNComboSede.SelectedItem)
 		
 		
 		' The administrative office defaults to Id_SedeGlobale only when it is unset. An existing
@@ -266,7 +266,7 @@ Partial Class BustePagaHQCorr
 		End If
 		
 		C_SedeAmm = BPNField.SelectedValue
-		Me.BPNField.Text = BPNField.SelectedItem.ToString
+		Me.BPNField.Text = BPNField.GetItemText(BPNField.SelectedItem)
 
         On Error Resume Next
 
@@ -407,7 +407,7 @@ Partial Class BustePagaHQCorr
 		' F_IdContoContatti.
 		If CheckFC.CheckState = System.Windows.Forms.CheckState.Checked Then
 			C_Creditore = DcCreditore.SelectedValue
-			DcCreditore.Text = DcCreditore.SelectedItem.ToString
+			DcCreditore.Text = DcCreditore.GetItemText(DcCreditore.SelectedItem)
 			
 			C_Conto = F_IdContoContatti(C_Creditore)
 			Me.BPNDCBItem.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_Conto)

@@ -56,7 +56,7 @@ Partial Friend Class BustePagaHQCorr
         If Not C_TipoAnagrafica = C_TipoAnagraficaNew Then
             MsgBox("E' cambiata la struttura della busta paga!!!!", MsgBoxStyle.OkCancel)
         End If
-        BPNDipendente.Text = BPNDipendente.SelectedItem.ToString
+        BPNDipendente.Text = BPNDipendente.GetItemText(BPNDipendente.SelectedItem)
 
         cn.Execute("update TempLggBusta" & NomePc & " set IdContatto = " & C_Contatto & " WHERE IdTipoR =0")
 
@@ -114,7 +114,7 @@ Uscita:
         On Error GoTo L0
 L0:
         C_Valuta = CDbl(BPNDcValuta.SelectedValue)
-        BPNDcValuta.Text = BPNDcValuta.SelectedItem.ToString
+        BPNDcValuta.Text = BPNDcValuta.GetItemText(BPNDcValuta.SelectedItem)
 
         cn.Execute("update TempLggBusta" & NomePc & " set idValuta = " & C_Valuta)
     End Sub

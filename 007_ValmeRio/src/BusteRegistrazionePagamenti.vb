@@ -161,7 +161,7 @@ DimErr:
         If DCBItem.SelectedValue Is Nothing Then Exit Sub
 
         C_IdConto = DCBItem.SelectedValue
-        DCBItem.Text = DCBItem.SelectedItem.ToString()
+        DCBItem.Text = DCBItem.GetItemText(DCBItem.SelectedItem)
         Ref_Nr.Focus()
     End Sub
 

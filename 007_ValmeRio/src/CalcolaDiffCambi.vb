@@ -560,7 +560,7 @@ L7:
 			Exit Sub
 		End If
 		Id_Progetto = DcProgettoL.SelectedValue
-		DcProgettoL.Text = DcProgettoL.SelectedItem.ToString
+		DcProgettoL.Text = DcProgettoL.GetItemText(DcProgettoL.SelectedItem)
 		DataInizio.Focus()
 	End Sub
 

@@ -493,7 +493,7 @@ Friend Class CambiApplicaEsercizioAperto
 
 		If DCSede.SelectedValue Is Nothing Then Exit Sub
 		C_Sede = CDbl(DCSede.SelectedValue)
-		DCSede.Text = DCSede.SelectedItem.ToString
+		DCSede.Text = DCSede.GetItemText(DCSede.SelectedItem)
 
 		If Not IsNt(C_Sede) Then
 			DCSede.Text = CaricaValore("elencosedi", "città", "idsede", C_Sede)

@@ -284,7 +284,7 @@ Err_:
 	Private Sub DCSede_SelectionChangeCommitted(ByVal sender As Object, ByVal e As EventArgs) Handles DCSede.SelectionChangeCommitted
         If DCSede.SelectedValue Is Nothing Then Exit Sub
         Id_sede = DCSede.SelectedValue
-        DCSede.Text = DCSede.SelectedItem.ToString
+        DCSede.Text = DCSede.GetItemText(DCSede.SelectedItem)
         Datainizio.Focus()
 	End Sub
 	

@@ -183,7 +183,7 @@ Friend Class CambiApplicaInforEuroStati
 
 
         C_stato = DCStato.SelectedValue
-        DCStato.Text = DCStato.SelectedItem.ToString()
+        DCStato.Text = DCStato.GetItemText(DCStato.SelectedItem)
         If Not IsNothing.IsNt(C_stato) Then
 
             DCStato.Text = CaricaValore("Stati", "DescStato", "idStato", C_stato)

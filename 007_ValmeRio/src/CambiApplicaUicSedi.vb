@@ -141,7 +141,7 @@ Friend Class CambiApplicaUicSedi
         End If
 
         Id_sede = DCSede.SelectedValue
-        DCSede.Text = DCSede.SelectedItem.ToString
+        DCSede.Text = DCSede.GetItemText(DCSede.SelectedItem)
         Datainizio.Focus()
 
     End Sub

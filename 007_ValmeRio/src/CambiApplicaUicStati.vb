@@ -217,7 +217,7 @@ Friend Class CambiApplicaUicStati
         If DCStato.SelectedValue Is Nothing Then Return
 
         C_Stato = DCStato.SelectedValue
-        DCStato.Text = DCStato.SelectedItem.ToString
+        DCStato.Text = DCStato.GetItemText(DCStato.SelectedItem)
 
         If Not IsNt(C_Stato) Then DCStato.Text = CaricaValore("Stati", "DescStato", "idStato", C_Stato)
         Datainizio.Focus()

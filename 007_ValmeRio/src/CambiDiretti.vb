@@ -47,7 +47,7 @@ Friend Class CambiDiretti
             Return
         End If
         C_Progetto = DcProgettoL2.SelectedValue
-        DcProgettoL2.Text = DcProgettoL2.SelectedItem.ToString
+        DcProgettoL2.Text = DcProgettoL2.GetItemText(DcProgettoL2.SelectedItem)
         ' Choosing a project starts a new entry, so the next save inserts a row instead of
         ' overwriting the row last shown.
         C_cambio = 0
@@ -339,7 +339,7 @@ Friend Class CambiDiretti
             Return
         End If
         C_Valuta = DCValute.SelectedValue
-        DCValute.Text = DCValute.SelectedItem.ToString
+        DCValute.Text = DCValute.GetItemText(DCValute.SelectedItem)
         If Not IsNt(C_Valuta) Then
             DCValute.Text = CaricaValore("valute", "descrizione", "id", C_Valuta)
             Inizio.Focus()

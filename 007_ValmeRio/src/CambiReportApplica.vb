@@ -193,7 +193,7 @@ Public Class CambiReportApplica
         ' Picking another project invalidates the currency, so C_valuta is zeroed below and
         ' re-read when the currency box is entered.
         C_progetto = DcProgettoL.SelectedValue
-        DcProgettoL.Text = DcProgettoL.SelectedItem.ToString
+        DcProgettoL.Text = DcProgettoL.GetItemText(DcProgettoL.SelectedItem)
 
         Cursor = System.Windows.Forms.Cursors.Default
 
@@ -488,7 +488,7 @@ Public Class CambiReportApplica
     Private Sub DCValute_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles DCValute.SelectionChangeCommitted
         If (DCValute.SelectedValue Is Nothing) Then Return
         C_valuta = DCValute.SelectedValue
-        DCValute.Text = DCValute.SelectedItem.ToString
+        DCValute.Text = DCValute.GetItemText(DCValute.SelectedItem)
         ' C_TempVal keeps the picked currency apart from C_valuta, which DCValute_Enter
         ' overwrites.
         C_TempVal = C_valuta
@@ -543,7 +543,7 @@ Public Class CambiReportApplica
     Private Sub DcQuale_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles DcQuale.SelectionChangeCommitted
         If (DcQuale.SelectedValue Is Nothing) Then Return
         C_quale = DcQuale.SelectedValue
-        DcQuale.Text = DcQuale.SelectedItem.ToString
+        DcQuale.Text = DcQuale.GetItemText(DcQuale.SelectedItem)
 
         If MsgBox(S_AskUpdateDati, MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
             ' The choice is saved for the shared Id_Progetto, and only when the user answers Yes.

@@ -23,7 +23,7 @@ Friend Class CambiTabella
     Private Sub DcProgettoL1_SelectionChangeCommitted(sender As Object, e As System.EventArgs) Handles DcProgettoL1.SelectionChangeCommitted
         If DcProgettoL1.SelectedValue Is Nothing Then Exit Sub
         C_Progetto = DcProgettoL1.SelectedValue
-        DcProgettoL1.Text = DcProgettoL1.SelectedItem.ToString
+        DcProgettoL1.Text = DcProgettoL1.GetItemText(DcProgettoL1.SelectedItem)
         DCValute.Focus()
 
     End Sub
@@ -66,7 +66,7 @@ Friend Class CambiTabella
         End If
 
         C_Valuta = DCValute.SelectedValue
-        DCValute.Text = DCValute.SelectedItem.ToString
+        DCValute.Text = DCValute.GetItemText(DCValute.SelectedItem)
 
         Dim nt As Boolean
         nt = IsNt(C_Valuta)

@@ -639,7 +639,7 @@ canc_err:
         If DcProgettoL1.SelectedValue Is Nothing Then Exit Sub
 
         Id_Progetto = DcProgettoL1.SelectedValue
-        DcProgettoL1.Text = DcProgettoL1.SelectedItem.ToString
+        DcProgettoL1.Text = DcProgettoL1.GetItemText(DcProgettoL1.SelectedItem)
 
         ' Only project 10000001 needs a branch, so focus goes to DCSede. Any other project clears
         ' the branch and moves straight to the apply button.
@@ -733,7 +733,7 @@ canc_err:
         If DCSede.SelectedValue Is Nothing Then Exit Sub
 
         C_Sede = DCSede.SelectedValue
-        DCSede.Text = DCSede.SelectedItem.ToString
+        DCSede.Text = DCSede.GetItemText(DCSede.SelectedItem)
         If IsNt(C_Sede) Then C_Sede = 0
         DCSede.Text = CaricaValore("elencosedi", "città", "idsede", C_Sede)
         If Not IsNt(C_Sede) Then

@@ -545,7 +545,7 @@ errori:
     Private Sub DcProgettoL1_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DcProgettoL1.SelectionChangeCommitted
         If DcProgettoL1.SelectedValue Is Nothing Then Exit Sub
         Id_Progetto = DcProgettoL1.SelectedValue
-        DcProgettoL1.Text = DcProgettoL1.SelectedItem.ToString()
+        DcProgettoL1.Text = DcProgettoL1.GetItemText(DcProgettoL1.SelectedItem)
         Command1.Focus()
     End Sub
 

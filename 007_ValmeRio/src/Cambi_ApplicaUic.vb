@@ -224,7 +224,7 @@ ERR_VariaDataDocumento:
         If DcProgettoL1.SelectedValue Is Nothing Then Exit Sub
 
         Id_Progetto = DcProgettoL1.SelectedValue
-        DcProgettoL1.Text = DcProgettoL1.SelectedItem.ToString
+        DcProgettoL1.Text = DcProgettoL1.GetItemText(DcProgettoL1.SelectedItem)
         Command1.Focus()
 
     End Sub

@@ -11,7 +11,7 @@ Friend Class Cambi_applica
         ' With no bound value there is no project id to store.
         If DcProgettoL1.SelectedValue Is Nothing Then Exit Sub
         Id_Progetto = DcProgettoL1.SelectedValue
-        DcProgettoL1.Text = DcProgettoL1.SelectedItem.ToString
+        DcProgettoL1.Text = DcProgettoL1.GetItemText(DcProgettoL1.SelectedItem)
         Command1.Focus()
 
     End Sub

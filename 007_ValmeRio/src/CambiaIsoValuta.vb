@@ -588,7 +588,7 @@ ErrorHandler:
             ' The chosen ID becomes the currency to replace. Leaving the box reloads both lists
             ' through CaricaDcValute.
             C_ValutaVecchia = DCValute0.SelectedValue
-            DCValute0.Text = DCValute0.SelectedItem.ToString
+            DCValute0.Text = DCValute0.GetItemText(DCValute0.SelectedItem)
             If Not IsNt(C_ValutaVecchia) Then
 
                 DCValute0.Text = CaricaValoriControlli.CaricaValore("valute", "descrizione", "id", C_ValutaVecchia)
@@ -628,7 +628,7 @@ ErrorHandler:
     Private Sub DcValute1_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DCValute1.SelectionChangeCommitted
         If DCValute1.SelectedValue Is Nothing Then Exit Sub
         C_Valuta = DCValute1.SelectedValue
-        DCValute1.Text = DCValute1.SelectedItem.ToString
+        DCValute1.Text = DCValute1.GetItemText(DCValute1.SelectedItem)
         DataInizio.Focus()
     End Sub
     Private Sub DcValute1_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DCValute1.Enter
@@ -868,7 +868,7 @@ ErrorHandler:
     Private Sub DCBItem_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DCBItem.SelectionChangeCommitted
         If DCBItem.SelectedValue Is Nothing Then Exit Sub
         C_ContoAppoggio = DCBItem.SelectedValue
-        DCBItem.Text = DCBItem.SelectedItem.ToString
+        DCBItem.Text = DCBItem.GetItemText(DCBItem.SelectedItem)
         Me.Command1.Focus()
     End Sub
     Private Sub DCBItem_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DCBItem.Enter

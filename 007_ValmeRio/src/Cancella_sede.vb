@@ -14,7 +14,7 @@ Friend Class Cancella_sede
         If DCSede.SelectedValue Is Nothing Then Exit Sub
         ' Option Strict Off lets the selected value convert implicitly to Double.
         C_Sede = DCSede.SelectedValue
-        DCSede.Text = DCSede.SelectedItem.ToString()
+        DCSede.Text = DCSede.GetItemText(DCSede.SelectedItem)
         If IsNt(C_Sede) Then C_Sede = 0
         ' The text is reset to the city stored for the id, so the box shows the saved name rather
         ' than typed text.

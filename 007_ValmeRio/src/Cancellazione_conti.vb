@@ -120,7 +120,7 @@ Private Sub Command4_Click(ByVal eventSender As System.Object, ByVal eventArgs A
             Dim appo As New ADODB.Recordset
 
             C_Conto = DCBItem.SelectedValue
-            DCBItem.Text = DCBItem.SelectedItem.ToString
+            DCBItem.Text = DCBItem.GetItemText(DCBItem.SelectedItem)
 
 
             If Not IsNothing.IsNt(C_Conto) Then
@@ -232,7 +232,7 @@ Private Sub Command4_Click(ByVal eventSender As System.Object, ByVal eventArgs A
         End If
 
         C_Progetto = DCProgetto.SelectedValue
-        DCProgetto.Text = DCProgetto.SelectedItem.ToString
+        DCProgetto.Text = DCProgetto.GetItemText(DCProgetto.SelectedItem)
 
 
         If Not IsNothing.IsNt(C_Progetto) Then

@@ -872,7 +872,7 @@ Partial Friend Class CespitiAmmRegistra
             Exit Sub
         End If
         C_Progetto = DcProgettoL.SelectedValue
-        DcProgettoL.Text = DcProgettoL.SelectedItem.ToString
+        DcProgettoL.Text = DcProgettoL.GetItemText(DcProgettoL.SelectedItem)
         CaricaAmmortamenti()
         Ridimensiona()
 
@@ -946,7 +946,7 @@ Partial Friend Class CespitiAmmRegistra
     Private Sub DCSede_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DCSede.SelectionChangeCommitted
         If DCSede.SelectedValue Is Nothing Then Exit Sub
         C_SedeAmm = DCSede.SelectedValue
-        DCSede.Text = DCSede.SelectedItem.ToString
+        DCSede.Text = DCSede.GetItemText(DCSede.SelectedItem)
 
         CaricaAmmortamenti()
         Ridimensiona()

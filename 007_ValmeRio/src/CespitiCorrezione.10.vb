@@ -9,7 +9,7 @@ Partial Friend Class CespitiCorrezione
         If DCSede.SelectedValue Is Nothing Then Exit Sub
         C_SedeAmm = DCSede.SelectedValue
         ' The shown text is replaced below by the city read from elencosedi for the chosen id.
-        DCSede.Text = DCSede.SelectedItem.ToString
+        DCSede.Text = DCSede.GetItemText(DCSede.SelectedItem)
         If Not IsNt(C_SedeAmm) Then
             DCSede.Text = CaricaValore("elencosedi", "città", "idsede", C_SedeAmm)
             DCBItem.Focus()
@@ -308,7 +308,7 @@ Partial Friend Class CespitiCorrezione
     Private Sub DcContatti_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DCContatti.SelectionChangeCommitted
         If DCContatti.SelectedValue Is Nothing Then Exit Sub
         C_Contatto = DCContatti.SelectedValue
-        DCContatti.Text = DCContatti.SelectedItem.ToString
+        DCContatti.Text = DCContatti.GetItemText(DCContatti.SelectedItem)
         If Not IsNt(C_Contatto) Then
             DCConservazione.Focus()
         End If
@@ -415,7 +415,7 @@ saltaContatti:
         ' SelectedValue is converted to Double here, and that id is used for every later name
         ' lookup.
         C_Stato = DCStato.SelectedValue
-        DCStato.Text = DCStato.SelectedItem.ToString
+        DCStato.Text = DCStato.GetItemText(DCStato.SelectedItem)
         If Not IsNt(C_Stato) Then
             DCStato.Text = CaricaValore("Stati", "DescStato", "idStato", C_Stato)
             DCContatti.Focus()

@@ -309,7 +309,7 @@ Partial Friend Class CespitiCorrezione
         ' SelectedValue is the idconto column set as value member, converted to Double on
         ' assignment.
         C_ContoFondo = DcBItemFondo0.SelectedValue
-        DcBItemFondo0.Text = DcBItemFondo0.SelectedItem.ToString
+        DcBItemFondo0.Text = DcBItemFondo0.GetItemText(DcBItemFondo0.SelectedItem)
 
         If Not IsNothing.IsNt(C_ContoFondo) Then
 
@@ -357,7 +357,7 @@ Partial Friend Class CespitiCorrezione
 
         ' Same flow as DcBItemFondo0, for the ripresa fund account stored in C_ContoFondoAmm.
         C_ContoFondoAmm = DcBItemFondo1.SelectedValue
-        DcBItemFondo1.Text = DcBItemFondo1.SelectedItem.ToString
+        DcBItemFondo1.Text = DcBItemFondo1.GetItemText(DcBItemFondo1.SelectedItem)
 
         If Not IsNothing.IsNt(C_ContoFondoAmm) Then
 
@@ -407,7 +407,7 @@ Partial Friend Class CespitiCorrezione
 
         ' The chosen currency id is kept in C_Valuta, and focus goes on to Prezzo.
         C_Valuta = DCValute.SelectedValue
-        DCValute.Text = DCValute.SelectedItem.ToString
+        DCValute.Text = DCValute.GetItemText(DCValute.SelectedItem)
 
         If Not IsNothing.IsNt(C_Valuta) Then
 

@@ -137,7 +137,7 @@ Partial Friend Class CespitiCorrezione
 
         ' SelectedValue is stored in a Double, so the bound id column must convert to a number.
         C_Conto = DCBItem.SelectedValue
-        DCBItem.Text = DCBItem.SelectedItem.ToString
+        DCBItem.Text = DCBItem.GetItemText(DCBItem.SelectedItem)
 
 
         If IsNt(C_Conto) = False Then
@@ -208,7 +208,7 @@ Partial Friend Class CespitiCorrezione
         ' After a valid quota account is chosen, its name is reloaded from conti and focus moves
         ' on to the currency.
         C_ContoQuota = DcBItemQuota0.SelectedValue
-        DcBItemQuota0.Text = DcBItemQuota0.SelectedItem.ToString
+        DcBItemQuota0.Text = DcBItemQuota0.GetItemText(DcBItemQuota0.SelectedItem)
 
         If IsNt(C_ContoQuota) = False Then
             DcBItemQuota0.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_ContoQuota)
@@ -245,7 +245,7 @@ Partial Friend Class CespitiCorrezione
 
         ' This sets the amortisation quota account, which is kept apart from C_ContoQuota.
         C_ContoQuotaAmm = DcBItemQuota1.SelectedValue
-        DcBItemQuota1.Text = DcBItemQuota1.SelectedItem.ToString
+        DcBItemQuota1.Text = DcBItemQuota1.GetItemText(DcBItemQuota1.SelectedItem)
 
         If IsNt(C_ContoQuotaAmm) = False Then
             DcBItemQuota1.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_ContoQuotaAmm)
@@ -285,7 +285,7 @@ Partial Friend Class CespitiCorrezione
         ' The condition id drives the shown description, and focus then moves to the installation
         ' date.
         C_Conservazione = DCConservazione.SelectedValue
-        DCConservazione.Text = DCConservazione.SelectedItem.ToString
+        DCConservazione.Text = DCConservazione.GetItemText(DCConservazione.SelectedItem)
 
         If IsNt(C_Conservazione) = False Then
             DCConservazione.Text = CaricaValore("CespitiConservazione", "Descrizione", "ID", C_Conservazione)
@@ -336,7 +336,7 @@ Partial Friend Class CespitiCorrezione
     Private Sub DcProgettoL0_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles DcProgettoL0.SelectionChangeCommitted
         If DcProgettoL0.SelectedValue Is Nothing Then Exit Sub
         C_Progetto = DcProgettoL0.SelectedValue
-        DcProgettoL0.Text = DcProgettoL0.SelectedItem.ToString
+        DcProgettoL0.Text = DcProgettoL0.GetItemText(DcProgettoL0.SelectedItem)
 
         If IsNt(C_Progetto) = False Then
             DcProgettoL0.Text = CaricaValore("progetti", "titolobreve", "id", C_Progetto)
@@ -420,7 +420,7 @@ Partial Friend Class CespitiCorrezione
         If DcProgettoL1.SelectedValue Is Nothing Then Exit Sub
 
         C_ProgettoAmm = DcProgettoL1.SelectedValue
-        DcProgettoL1.Text = DcProgettoL1.SelectedItem.ToString
+        DcProgettoL1.Text = DcProgettoL1.GetItemText(DcProgettoL1.SelectedItem)
 
         If IsNt(C_Progetto) = False Then
             DcProgettoL1.Text = CaricaValore("progetti", "titolobreve", "id", C_ProgettoAmm)

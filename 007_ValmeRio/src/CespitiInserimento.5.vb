@@ -37,7 +37,7 @@ Partial Friend Class CespitiInserimento
 		' SelectedValue is converted implicitly to Double, so the value member loaded into the
 		' list must be numeric.
 		C_Conto = DCBItem.SelectedValue
-		DCBItem.Text = DCBItem.SelectedItem.ToString
+		DCBItem.Text = DCBItem.GetItemText(DCBItem.SelectedItem)
 		If Not IsNt(C_Conto) Then
 			' This replaces the text set just above with the name and report code read from conti
 			' for the chosen id.
@@ -90,7 +90,7 @@ Partial Friend Class CespitiInserimento
 	Private Sub DcBItemQuota_SelectionChangeCommitted(ByVal sender As Object, ByVal e As EventArgs) Handles DcBItemQuota.SelectionChangeCommitted
 		If DcBItemQuota.SelectedValue Is Nothing Then Exit Sub
 		C_ContoQuota = DcBItemQuota.SelectedValue
-		DcBItemQuota.Text = DcBItemQuota.SelectedItem.ToString
+		DcBItemQuota.Text = DcBItemQuota.GetItemText(DcBItemQuota.SelectedItem)
 		If Not IsNt(C_ContoQuota) Then
 			DCValute.Focus()
 		End If
@@ -112,7 +112,7 @@ Partial Friend Class CespitiInserimento
 	Private Sub DcBItemFondo_SelectionChangeCommitted(ByVal sender As Object, ByVal e As EventArgs) Handles DcBItemFondo.SelectionChangeCommitted
 		If DcBItemFondo.SelectedValue Is Nothing Then Exit Sub
 		C_ContoFondo = DcBItemFondo.SelectedValue
-		DcBItemFondo.Text = DcBItemFondo.SelectedItem.ToString
+		DcBItemFondo.Text = DcBItemFondo.GetItemText(DcBItemFondo.SelectedItem)
 		If Not IsNt(C_ContoFondo) Then
 			DcBItemQuota.Focus()
 		End If
@@ -136,7 +136,7 @@ Partial Friend Class CespitiInserimento
 	Private Sub DcConservazione_SelectionChangeCommitted(ByVal sender As Object, ByVal e As EventArgs) Handles DCConservazione.SelectionChangeCommitted
 		If DCConservazione.SelectedValue Is Nothing Then Exit Sub
 		C_Conservazione = DCConservazione.SelectedValue
-		DCConservazione.Text = DCConservazione.SelectedItem.ToString
+		DCConservazione.Text = DCConservazione.GetItemText(DCConservazione.SelectedItem)
 		If Not IsNt(C_Conservazione) Then
 			DataInstallazione.Focus()
 		End If
@@ -159,7 +159,7 @@ Partial Friend Class CespitiInserimento
 	Private Sub DcProgettoL_SelectionChangeCommitted(ByVal sender As Object, ByVal e As EventArgs) Handles DcProgettoL.SelectionChangeCommitted
 		If DcProgettoL.SelectedValue Is Nothing Then Exit Sub
 		C_Progetto = DcProgettoL.SelectedValue
-		DcProgettoL.Text = DcProgettoL.SelectedItem.ToString
+		DcProgettoL.Text = DcProgettoL.GetItemText(DcProgettoL.SelectedItem)
 		' Focus order: project, then site, then asset account, fund account, share account and
 		' currency.
 		If Not IsNt(C_Progetto) Then
@@ -248,7 +248,7 @@ l0:
 	Private Sub DCSede_SelectionChangeCommitted(ByVal sender As Object, ByVal e As EventArgs) Handles DCSede.SelectionChangeCommitted
 		If DCSede.SelectedValue Is Nothing Then Exit Sub
 		C_SedeAmm = DCSede.SelectedValue
-		DCSede.Text = DCSede.SelectedItem.ToString
+		DCSede.Text = DCSede.GetItemText(DCSede.SelectedItem)
 		If Not IsNt(C_SedeAmm) Then
 			DCBItem.Focus()
 		End If
@@ -396,7 +396,7 @@ l0:
 	Private Sub DcContatti_SelectionChangeCommitted(ByVal sender As Object, ByVal e As EventArgs) Handles DCContatti.SelectionChangeCommitted
 		If DCContatti.SelectedValue Is Nothing Then Exit Sub
 		C_Contatto = DCContatti.SelectedValue
-		DCContatti.Text = DCContatti.SelectedItem.ToString
+		DCContatti.Text = DCContatti.GetItemText(DCContatti.SelectedItem)
 		If Not IsNt(C_Contatto) Then
 			DCConservazione.Focus()
 		End If
@@ -464,7 +464,7 @@ l0:
 	Private Sub DCStato_SelectionChangeCommitted(ByVal sender As Object, ByVal e As EventArgs) Handles DCStato.SelectionChangeCommitted
 		If DCStato.SelectedValue Is Nothing Then Exit Sub
 		C_Stato = DCStato.SelectedValue
-		DCStato.Text = DCStato.SelectedItem.ToString
+		DCStato.Text = DCStato.GetItemText(DCStato.SelectedItem)
 		' Focus order: status, then supplier, then storage, then installation date.
 		If Not IsNt(C_Stato) Then
 			DCContatti.Focus()

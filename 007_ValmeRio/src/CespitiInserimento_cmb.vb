@@ -273,7 +273,7 @@ Partial Friend Class CespitiInserimento
         End If
 
         C_Valuta = DCValute.SelectedValue
-        DCValute.Text = DCValute.SelectedItem.ToString
+        DCValute.Text = DCValute.GetItemText(DCValute.SelectedItem)
 
         If IsNothing.IsNt(C_Valuta) = False Then
             ' The text is replaced by the stored description looked up by id, which overwrites the
@@ -386,7 +386,7 @@ Partial Friend Class CespitiInserimento
 
         ' Only the shown text changes; C_Procedura keeps the value worked out from the euro
         ' amount, so picking an entry here does not change it.
-        DcProcAcq.Text = DcProcAcq.SelectedItem.ToString
+        DcProcAcq.Text = DcProcAcq.GetItemText(DcProcAcq.SelectedItem)
 
     End Sub
 

@@ -528,7 +528,7 @@ L0:
             Exit Sub
         End If
         C_Procedura = DcProcAcq.SelectedValue
-        DcProcAcq.Text = DcProcAcq.SelectedItem.ToString
+        DcProcAcq.Text = DcProcAcq.GetItemText(DcProcAcq.SelectedItem)
         If Not IsNothing.IsNt(C_Procedura) Then
             DcProgettoL.Focus()
         End If
@@ -554,7 +554,7 @@ L0:
             Exit Sub
         End If
         C_Conservazione = DCConservazione.SelectedValue
-        DCConservazione.Text = DCConservazione.SelectedItem.ToString
+        DCConservazione.Text = DCConservazione.GetItemText(DCConservazione.SelectedItem)
         If Not IsNothing.IsNt(C_Conservazione) Then
             Command2.Focus()
         End If

@@ -110,7 +110,7 @@ errori:
         End If
         ' C_finanziatore is set before the grid refresh, which filters on the combo text.
         C_finanziatore = DCFinanziatore.SelectedValue
-        DCFinanziatore.Text = DCFinanziatore.SelectedItem.ToString
+        DCFinanziatore.Text = DCFinanziatore.GetItemText(DCFinanziatore.SelectedItem)
         If Not IsNt(C_finanziatore) Then
             Ridimensiona()
             DCTipoAcq.Focus()
@@ -156,7 +156,7 @@ errori:
             Exit Sub
         End If
         C_TipoAcq = DCTipoAcq.SelectedValue
-        DCTipoAcq.Text = DCTipoAcq.SelectedItem.ToString
+        DCTipoAcq.Text = DCTipoAcq.GetItemText(DCTipoAcq.SelectedItem)
         If Not IsNt(C_TipoAcq) Then tipo.Focus()
     End Sub
 

@@ -12,7 +12,7 @@ Friend Class ChiudiProgetto
 	Private Sub DcProgettoL_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DcProgettoL.SelectionChangeCommitted
 		If DcProgettoL.SelectedValue Is Nothing Then Exit Sub
 		C_Progetto = CDbl(DcProgettoL.SelectedValue)
-		DcProgettoL.Text = DcProgettoL.SelectedItem.ToString
+		DcProgettoL.Text = DcProgettoL.GetItemText(DcProgettoL.SelectedItem)
 		If Not IsNt(C_Progetto) Then
 			Iddateend.Text = FormatDateTime(F_DateProroga(C_Progetto), DateFormat.ShortDate)
 			Iddateend.Focus()

@@ -12,7 +12,7 @@ Friend Class ChiudiSede
         End If
 
         C_Sede = CDbl(DCSede.SelectedValue)
-        DCSede.Text = DCSede.SelectedItem.ToString
+        DCSede.Text = DCSede.GetItemText(DCSede.SelectedItem)
         If IsNt(C_Sede) Then
             C_Sede = 0
         End If

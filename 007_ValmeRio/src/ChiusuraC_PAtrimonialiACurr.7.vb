@@ -36,7 +36,7 @@ Partial Friend Class ChiusuraC_PAtrimonialiACurr
         ' Leaves the current project unchanged when the commit carries no value.
         If DcProgettoL.SelectedValue Is Nothing Then Exit Sub
         C_Progetto = DcProgettoL.SelectedValue
-        DcProgettoL.Text = DcProgettoL.SelectedItem.ToString
+        DcProgettoL.Text = DcProgettoL.GetItemText(DcProgettoL.SelectedItem)
         Me.Cursor = System.Windows.Forms.Cursors.Default
         ' The report currency depends on the project, so it is refreshed whenever the project
         ' changes.

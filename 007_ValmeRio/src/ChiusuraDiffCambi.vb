@@ -537,7 +537,7 @@ Errore:
 
         Me.Cursor = System.Windows.Forms.Cursors.Default
         C_Progetto = DcProgettoL.SelectedValue
-        DcProgettoL.Text = DcProgettoL.SelectedItem.ToString
+        DcProgettoL.Text = DcProgettoL.GetItemText(DcProgettoL.SelectedItem)
 
         CaricaChiusure()
         CalcolaTotali()
@@ -649,7 +649,7 @@ Errore:
         On Error Resume Next
         ' C_Contatto limits the rebuild only when Check3 is checked.
         C_Contatto = DataCombo2.SelectedValue
-        DataCombo2.Text = DataCombo2.SelectedItem.ToString
+        DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
         CaricaChiusure()
         CalcolaTotali()
         Ridimensiona()

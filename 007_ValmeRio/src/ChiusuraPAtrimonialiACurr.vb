@@ -481,7 +481,7 @@ Partial Friend Class ChiusuraPAtrimonialiACurr
 
         If DcProgettoL.SelectedValue Is Nothing Then Exit Sub
         C_Progetto = DcProgettoL.SelectedValue
-        DcProgettoL.Text = DcProgettoL.SelectedItem.ToString
+        DcProgettoL.Text = DcProgettoL.GetItemText(DcProgettoL.SelectedItem)
 
         Me.Cursor = System.Windows.Forms.Cursors.Default
         C_ValutaReport = F_ValutaReport(C_Progetto)
@@ -657,7 +657,7 @@ L0:
         If DCSede.SelectedValue Is Nothing Then Exit Sub
 
         C_Sede = DCSede.SelectedValue
-        DCSede.Text = DCSede.SelectedItem.ToString
+        DCSede.Text = DCSede.GetItemText(DCSede.SelectedItem)
 
         If Not IsNt(C_Sede) Then
             DCSede.Text = CaricaValore("elencosedi", "città", "idsede", C_Sede)
@@ -1345,7 +1345,7 @@ L0:
         On Error GoTo L0
 L0:
         C_ValutaDest = DcDest.SelectedValue
-        DcDest.Text = DcDest.SelectedItem.ToString
+        DcDest.Text = DcDest.GetItemText(DcDest.SelectedItem)
 
         If IsNt(C_ValutaOr) Then Exit Sub
     End Sub
@@ -1356,7 +1356,7 @@ L0:
         On Error GoTo L0
 L0:
         C_ValutaOr = DCOr.SelectedValue
-        DCOr.Text = DCOr.SelectedItem.ToString
+        DCOr.Text = DCOr.GetItemText(DCOr.SelectedItem)
 
         If IsNt(C_ValutaOr) Then Exit Sub
     End Sub

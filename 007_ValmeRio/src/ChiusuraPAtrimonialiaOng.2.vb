@@ -153,7 +153,7 @@ Partial Friend Class ChiusuraPAtrimonialiaOng
             Exit Sub
         End If
         C_Progetto = CDbl(DcProgettoL.SelectedValue)
-        DcProgettoL.Text = DcProgettoL.SelectedItem.ToString
+        DcProgettoL.Text = DcProgettoL.GetItemText(DcProgettoL.SelectedItem)
         Me.Cursor = System.Windows.Forms.Cursors.Default
         ' Changing project clears both dates, so they are entered again for the new project.
         DataFine.Text = ""
@@ -283,7 +283,7 @@ Partial Friend Class ChiusuraPAtrimonialiaOng
             Exit Sub
         Else
             C_Sede = CDbl(DCSede.SelectedValue)
-            DCSede.Text = DCSede.SelectedItem.ToString
+            DCSede.Text = DCSede.GetItemText(DCSede.SelectedItem)
             If Not IsNt((C_Sede)) Then
                 DCSede.Text = CaricaValore("elencosedi", "città", "idsede", C_Sede)
                 DataFine.Focus()

@@ -835,7 +835,7 @@ Errore:
 
 
         CP_Conto = DGADCBItem.SelectedValue
-        DGADCBItem.Text = DGADCBItem.SelectedItem.ToString
+        DGADCBItem.Text = DGADCBItem.GetItemText(DGADCBItem.SelectedItem)
         DGADescrizione.Focus()
     End Sub
     Private Sub DGADCBItem_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DGADCBItem.Enter
@@ -1036,7 +1036,7 @@ prova1:
 
         Me.Cursor = System.Windows.Forms.Cursors.Default
         C_Sede = DcSedi.SelectedValue
-        DcSedi.Text = DcSedi.SelectedItem.ToString
+        DcSedi.Text = DcSedi.GetItemText(DcSedi.SelectedItem)
 
         DGADCBItem.Focus()
 

@@ -49,7 +49,7 @@ EsciSubito:
         End If
         Me.Cursor = Cursors.Default
         C_Sede = CType(DcSedi.SelectedValue, Double)
-        DcSedi.Text = DcSedi.SelectedItem.ToString()
+        DcSedi.Text = DcSedi.GetItemText(DcSedi.SelectedItem)
         CaricaChiusureNew()
         RidimensionaC_Trasf()
     End Sub
@@ -112,7 +112,7 @@ EsciSubito:
             Exit Sub
         End If
         C_Progetto = CType(DcProgettoL.SelectedValue, Double)
-        DcProgettoL.Text = DcProgettoL.SelectedItem.ToString()
+        DcProgettoL.Text = DcProgettoL.GetItemText(DcProgettoL.SelectedItem)
         Me.Cursor = Cursors.Default
         CaricaChiusureNew()
         RidimensionaC_Trasf()

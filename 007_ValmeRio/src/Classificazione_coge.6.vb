@@ -181,7 +181,7 @@ Partial Friend Class Classificazione_coge
         If DCQuadroBil.SelectedValue Is Nothing Then Exit Sub
 
         C_Macro = DCQuadroBil.SelectedValue
-        DCQuadroBil.Text = DCQuadroBil.SelectedItem.ToString
+        DCQuadroBil.Text = DCQuadroBil.GetItemText(DCQuadroBil.SelectedItem)
 
         If Id_SedeGlobale = 1 Then
 
@@ -286,7 +286,7 @@ Partial Friend Class Classificazione_coge
         C_Cee = DcCee.SelectedValue
 
         C_idCodice = CaricaValore("gruppicogericlcee", "idcodice", "idautonumber", C_Cee)
-        DcCee.Text = DcCee.SelectedItem.ToString
+        DcCee.Text = DcCee.GetItemText(DcCee.SelectedItem)
         Command4.Focus()
 
         If Not IsNt(C_Cee) Then

@@ -149,7 +149,7 @@ errorHandler:
 
 		' Choosing an item saves it at once; there is no separate confirm step.
 		C_Gruppo = DataCombo1.SelectedValue
-		DataCombo1.Text = DataCombo1.SelectedItem.ToString
+		DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem)
 		errore = False
 		Salvataggio()
 		If errore = False Then Azzera()

@@ -487,7 +487,7 @@ Partial Friend Class ControlloProceduraAcquisto
 	Private Sub DcTipoAcq_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles DCTipoAcq.SelectionChangeCommitted
 		If DCTipoAcq.SelectedValue Is Nothing Then Exit Sub
 		C_TipoAcq = DCTipoAcq.SelectedValue
-		DCTipoAcq.Text = DCTipoAcq.SelectedItem.ToString
+		DCTipoAcq.Text = DCTipoAcq.GetItemText(DCTipoAcq.SelectedItem)
 		If IsNothing.IsNt(C_Procedura) = False Then
 			DCValute.Focus()
 		End If
@@ -521,7 +521,7 @@ Partial Friend Class ControlloProceduraAcquisto
 	Private Sub DCValute_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles DCValute.SelectionChangeCommitted
 		If DCValute.SelectedValue Is Nothing Then Exit Sub
 		C_Valuta = DCValute.SelectedValue
-		DCValute.Text = DCValute.SelectedItem.ToString
+		DCValute.Text = DCValute.GetItemText(DCValute.SelectedItem)
 		If IsNothing.IsNt(C_Valuta) = False Then
 			Prezzo.Focus()
 		End If
@@ -615,7 +615,7 @@ Partial Friend Class ControlloProceduraAcquisto
 	Private Sub DcProcAcq_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles DcProcAcq.SelectionChangeCommitted
 		If DcProcAcq.SelectedValue Is Nothing Then Exit Sub
 		C_Procedura = DcProcAcq.SelectedValue
-		DcProcAcq.Text = DcProcAcq.SelectedItem.ToString
+		DcProcAcq.Text = DcProcAcq.GetItemText(DcProcAcq.SelectedItem)
 		If IsNothing.IsNt(C_Procedura) = False Then
 			Command2.Focus()
 		End If
@@ -677,7 +677,7 @@ Partial Friend Class ControlloProceduraAcquisto
 	Private Sub DCBItem_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles DCBItem.SelectionChangeCommitted
 		If DCBItem.SelectedValue Is Nothing Then Exit Sub
 		C_Conto = DCBItem.SelectedValue
-		DCBItem.Text = DCBItem.SelectedItem.ToString
+		DCBItem.Text = DCBItem.GetItemText(DCBItem.SelectedItem)
 		If IsNothing.IsNt(C_Conto) = False Then
 			DCTipoAcq.Focus()
 		End If
@@ -709,7 +709,7 @@ Partial Friend Class ControlloProceduraAcquisto
 	Private Sub DcProgettoL_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles DcProgettoL.SelectionChangeCommitted
 		If DcProgettoL.SelectedValue Is Nothing Then Exit Sub
 		C_Progetto = DcProgettoL.SelectedValue
-		DcProgettoL.Text = DcProgettoL.SelectedItem.ToString
+		DcProgettoL.Text = DcProgettoL.GetItemText(DcProgettoL.SelectedItem)
 		If IsNothing.IsNt(C_Progetto) = False Then
 			Ridimensiona()
 			Descrizione.Focus()
@@ -814,7 +814,7 @@ Partial Friend Class ControlloProceduraAcquisto
 	Private Sub DCSede_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles DCSede.SelectionChangeCommitted
 		If DCSede.SelectedValue Is Nothing Then Exit Sub
 		C_SedeAmm = DCSede.SelectedValue
-		DCSede.Text = DCSede.SelectedItem.ToString
+		DCSede.Text = DCSede.GetItemText(DCSede.SelectedItem)
 		If IsNothing.IsNt(C_SedeAmm) = False Then
 			DCBItem.Focus()
 		End If

@@ -489,7 +489,7 @@ errori:
 	Private Sub DataCombo3_SelectionChangeCommitted(ByVal sender As Object, ByVal e As EventArgs) Handles DataCombo3.SelectionChangeCommitted
         If DataCombo3.SelectedValue Is Nothing Then Exit Sub
         C_contoCp = CDbl(DataCombo3.SelectedValue)
-        DataCombo3.Text = DataCombo3.SelectedItem.ToString
+        DataCombo3.Text = DataCombo3.GetItemText(DataCombo3.SelectedItem)
 
         If IsNt(C_contoCp) Then
             DataCombo3.Focus()
@@ -1202,7 +1202,7 @@ EventExitSub:
 
         C_Contatto = CDbl(DataCombo1.SelectedValue)
 
-        DataCombo1.Text = DataCombo1.SelectedItem.ToString
+        DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem)
 
         If Not IsNt(C_Contatto) Then
             VariabiliComuni.Variabile_passaggio = C_Contatto

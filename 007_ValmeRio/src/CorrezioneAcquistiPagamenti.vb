@@ -29,7 +29,7 @@ Friend Class CorrezioneAcquistiPagamenti
         If DataCombo1.SelectedValue Is Nothing Then Exit Sub
         On Error Resume Next
         C_Contatto = CInt(DataCombo1.SelectedValue)
-        DataCombo1.Text = DataCombo1.SelectedItem.ToString
+        DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem)
         If Not IsNt(C_Contatto) Then
             Ridimensiona_riepilogo()
         End If

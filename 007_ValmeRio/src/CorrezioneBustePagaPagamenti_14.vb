@@ -135,7 +135,7 @@ Prosegui:
         If DataCombo1.SelectedValue Is Nothing Then Exit Sub
         On Error Resume Next
         C_Contatto = DataCombo1.SelectedValue
-        DataCombo1.Text = DataCombo1.SelectedItem.ToString
+        DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem)
 
         Ridimensiona_riepilogo()
     End Sub

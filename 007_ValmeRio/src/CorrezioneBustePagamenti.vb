@@ -58,7 +58,7 @@ Friend Class CorrezioneBustePagamenti
         If DCBItem.SelectedValue Is Nothing Then : Return : End If
         ' C_contoCp is the account of the first ledger leg and of the payment row.
         C_contoCp = DCBItem.SelectedValue
-        DCBItem.Text = DCBItem.SelectedItem.ToString
+        DCBItem.Text = DCBItem.GetItemText(DCBItem.SelectedItem)
         If IsNt(C_contoCp) Then
             DCBItem.Focus()
         Else
@@ -140,7 +140,7 @@ Friend Class CorrezioneBustePagamenti
     Private Sub DataCombo1_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles DataCombo1.SelectionChangeCommitted
         If DataCombo1.SelectedValue Is Nothing Then : Return : End If
         C_Contatto = DataCombo1.SelectedValue
-        DataCombo1.Text = DataCombo1.SelectedItem.ToString
+        DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem)
         If Not IsNt(C_Contatto) Then
             Variabile_passaggio = C_Contatto
             C_Conto = IdContoRiLeggi(Variabile_passaggio)
@@ -222,7 +222,7 @@ Friend Class CorrezioneBustePagamenti
     Private Sub DataCombo3_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles DataCombo3.SelectionChangeCommitted
         If DataCombo3.SelectedValue Is Nothing Then : Return : End If
         C_ValutaPagamento = DataCombo3.SelectedValue
-        DataCombo3.Text = DataCombo3.SelectedItem.ToString
+        DataCombo3.Text = DataCombo3.GetItemText(DataCombo3.SelectedItem)
 
         If Not IsNt(C_Valuta) Then
             Acconti.Enabled = True

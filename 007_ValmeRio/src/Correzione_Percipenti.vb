@@ -17,7 +17,7 @@ Friend Class Correzione_Percipenti
 		If DataCombo3.SelectedValue Is Nothing Then Exit Sub
 		' SelectedValue converts implicitly to Double under Option Strict Off.
 		C_Contatto = DataCombo3.SelectedValue
-		DataCombo3.Text = DataCombo3.SelectedItem.ToString
+		DataCombo3.Text = DataCombo3.GetItemText(DataCombo3.SelectedItem)
 		If IsNt(C_Contatto) Then Exit Sub
 		CaricaPercipienti()
 		DataCombo1.Focus()
@@ -104,7 +104,7 @@ Friend Class Correzione_Percipenti
 	Private Sub DataCombo1_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataCombo1.SelectionChangeCommitted
 		If DataCombo1.SelectedValue Is Nothing Then Exit Sub
 		Id_percipienti = DataCombo1.SelectedValue
-		DataCombo1.Text = DataCombo1.SelectedItem.ToString
+		DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem)
 		Command1.Focus()
 	End Sub
 	

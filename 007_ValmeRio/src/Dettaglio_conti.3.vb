@@ -209,7 +209,7 @@ Partial Friend Class Dettaglio_conti
         ' The committed value is kept before the text is reset, so the Enter/Tab path below can
         ' reuse it.
         C_livello = DCTipoConto.SelectedValue
-        DCTipoConto.Text = DCTipoConto.SelectedItem.ToString
+        DCTipoConto.Text = DCTipoConto.GetItemText(DCTipoConto.SelectedItem)
 
         If IsNt(C_livello) Then Exit Sub
 
@@ -253,7 +253,7 @@ Partial Friend Class Dettaglio_conti
         ' From here on, errors are skipped, including those raised inside Salvataggio.
         On Error Resume Next
         C_gruppocoge = DCConti.SelectedValue
-        DCConti.Text = DCConti.SelectedItem.ToString
+        DCConti.Text = DCConti.GetItemText(DCConti.SelectedItem)
 
 
         ' Each required field stops the save with the same message and sets Errore. That keeps the

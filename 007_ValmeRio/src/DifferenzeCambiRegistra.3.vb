@@ -54,7 +54,7 @@ Partial Friend Class DifferenzeCambiRegistra
         ' Nothing selected means there is no account to filter by.
         If DataBItem.SelectedValue Is Nothing Then Exit Sub
         C_ContoF = DataBItem.SelectedValue
-        DataBItem.Text = DataBItem.SelectedItem.ToString
+        DataBItem.Text = DataBItem.GetItemText(DataBItem.SelectedItem)
 
         ' No account was chosen, so the grid is left as it is.
         If IsNt(C_ContoF) = True Then

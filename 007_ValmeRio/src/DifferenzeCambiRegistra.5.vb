@@ -367,7 +367,7 @@ L0:
 		If DcProgettoL.SelectedValue Is Nothing Then Exit Sub
 		
 		C_Progetto = DcProgettoL.SelectedValue
-		DcProgettoL.Text = DcProgettoL.SelectedItem.ToString
+		DcProgettoL.Text = DcProgettoL.GetItemText(DcProgettoL.SelectedItem)
 		If IsNt(C_Progetto) = True Then Exit Sub
 		On Error Resume Next
 		
@@ -510,7 +510,7 @@ Fine:
 		If DCSede.SelectedValue Is Nothing Then Exit Sub
 		
 		C_Sede = DCSede.SelectedValue
-		DCSede.Text = DCSede.SelectedItem.ToString
+		DCSede.Text = DCSede.GetItemText(DCSede.SelectedItem)
 		If IsNt(C_Sede) = True Then Exit Sub
 		DCSede.Text = CaricaValore("elencosedi", "città", "idsede", C_Sede)
 		On Error Resume Next

@@ -79,7 +79,7 @@ Partial Friend Class DifferenzeCambiRegistra
 
 		C_Valuta = DataValute.SelectedValue
 
-		DataValute.Text = DataValute.SelectedItem.ToString
+		DataValute.Text = DataValute.GetItemText(DataValute.SelectedItem)
 		' The selected item's text is replaced by the description looked up from C_Valuta.
 		DataValute.Text = CaricaValore("valute", "descrizione", "id", C_Valuta)
 

@@ -291,7 +291,7 @@ errore:
         ' The selected value is kept as the account id.
         CP_Conto = DGADCBItem.SelectedValue
 
-        DGADCBItem.Text = DGADCBItem.SelectedItem.ToString
+        DGADCBItem.Text = DGADCBItem.GetItemText(DGADCBItem.SelectedItem)
         DGADescrizione.Focus()
 
     End Sub

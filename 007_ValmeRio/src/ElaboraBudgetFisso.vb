@@ -1207,7 +1207,7 @@ L0:
         On Error GoTo L0
         C_Progetto = 0
         C_Progetto = DataCombo3.SelectedValue
-        DataCombo3.Text = DataCombo3.SelectedItem.ToString
+        DataCombo3.Text = DataCombo3.GetItemText(DataCombo3.SelectedItem)
         If IsNt(C_Progetto) Then Exit Sub
         On Error Resume Next
         Command2.Enabled = True

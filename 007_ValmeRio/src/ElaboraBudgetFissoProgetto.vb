@@ -909,7 +909,7 @@ L0:
     On Error GoTo L0
     Id_Progetto = 0
     Id_Progetto = DataCombo3.SelectedValue
-    DataCombo3.Text = DataCombo3.SelectedItem.ToString
+    DataCombo3.Text = DataCombo3.GetItemText(DataCombo3.SelectedItem)
     Ridimensiona()
     Carica_DateReport()
     DCInterim.Focus()

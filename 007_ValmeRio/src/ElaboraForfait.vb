@@ -1963,7 +1963,7 @@ ErrorProcess:
         C_Progetto = 0
         ' 0 stands for no project; the handler stops before enabling Command2 in that case.
         C_Progetto = DataCombo3.SelectedValue
-        DataCombo3.Text = DataCombo3.SelectedItem.ToString
+        DataCombo3.Text = DataCombo3.GetItemText(DataCombo3.SelectedItem)
         If IsNt(C_Progetto) Then Exit Sub
 
         On Error Resume Next

@@ -150,7 +150,7 @@ Partial Class Elenco_ContiBadge
         ' Choosing an account saves at once with the branch option already checked, so the option
         ' must be set before the account is picked.
         C_Conto = DataCombo1.SelectedValue
-        DataCombo1.Text = DataCombo1.SelectedItem.ToString
+        DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem)
         Errore = False
         Salvataggio()
         If Errore = True Then

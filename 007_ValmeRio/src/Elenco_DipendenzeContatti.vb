@@ -223,7 +223,7 @@ Friend Class Elenco_DipendenzeContatti
         If DCStato.SelectedValue Is Nothing Then
         Else
             C_Stato = DCStato.SelectedValue
-            DCStato.Text = DCStato.SelectedItem.ToString
+            DCStato.Text = DCStato.GetItemText(DCStato.SelectedItem)
 
             Ridimensiona()
         End If
@@ -242,7 +242,7 @@ Friend Class Elenco_DipendenzeContatti
         If DcSede.SelectedValue Is Nothing Then
         Else
             C_Sede1 = DcSede.SelectedValue
-            DcSede.Text = DcSede.SelectedItem.ToString
+            DcSede.Text = DcSede.GetItemText(DcSede.SelectedItem)
 
             Ridimensiona()
         End If
@@ -370,7 +370,7 @@ Friend Class Elenco_DipendenzeContatti
         ' filter C_Sede1.
         If DataCombo2.SelectedValue Is Nothing Then Exit Sub
         C_Sede = DataCombo2.SelectedValue
-        DataCombo2.Text = DataCombo2.SelectedItem.ToString
+        DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
 
         On Error Resume Next
 
@@ -411,7 +411,7 @@ Friend Class Elenco_DipendenzeContatti
 
         If DataCombo1.SelectedValue Is Nothing Then Exit Sub
         C_Contatto = DataCombo1.SelectedValue
-        DataCombo1.Text = DataCombo1.SelectedItem.ToString
+        DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem)
 
         Command2.Focus()
     End Sub

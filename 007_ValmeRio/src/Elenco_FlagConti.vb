@@ -103,7 +103,7 @@ Friend Class Elenco_FlagConti
         If DataCombo1.SelectedValue Is Nothing Then Exit Sub
         ' Picking an item saves it at once, with no separate confirm step.
         C_Conto = DataCombo1.SelectedValue
-        DataCombo1.Text = DataCombo1.SelectedItem.ToString
+        DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem)
         Errore = False
         Salvataggio()
         If Errore = True Then Exit Sub

@@ -76,7 +76,7 @@ Partial Class EsportaInExcel
         ' CDbl throws if SelectedValue is not numeric, so the value member bound by CaricaCB
         ' ("idsede") must hold numbers.
         C_SedeCompetenza = CDbl(DCSedeComp.SelectedValue)
-        DCSedeComp.Text = DCSedeComp.SelectedItem.ToString
+        DCSedeComp.Text = DCSedeComp.GetItemText(DCSedeComp.SelectedItem)
 
         If Not IsNt(C_SedeCompetenza) Then
             ' Replaces the text set just above with the city looked up for the stored id. Focus
@@ -131,7 +131,7 @@ Partial Class EsportaInExcel
         ' Same rule as the competence box: a committed selection with no value keeps the earlier
         ' C_SedeAmm.
         C_SedeAmm = CDbl(DCSedeAmm.SelectedValue)
-        DCSedeAmm.Text = DCSedeAmm.SelectedItem.ToString
+        DCSedeAmm.Text = DCSedeAmm.GetItemText(DCSedeAmm.SelectedItem)
 
         If Not IsNt(C_SedeAmm) Then
             DCSedeAmm.Text = CaricaValore("elencosedi", "città", "idSede", C_SedeAmm)

@@ -47,7 +47,7 @@ Partial Friend Class EsportaInExcel
 	Private Sub DCSede_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DCSede.SelectionChangeCommitted
 		If DCSede.SelectedValue Is Nothing Then Return
 		C_Sede = DCSede.SelectedValue
-		DCSede.Text = DCSede.SelectedItem.ToString
+		DCSede.Text = DCSede.GetItemText(DCSede.SelectedItem)
 		' Changing the office resets the range fields to 0.
 		N_Inizio.Text = CStr(0)
 		N_Fine.Text = CStr(0)
@@ -81,7 +81,7 @@ Partial Friend Class EsportaInExcel
         If DataBItem.SelectedValue Is Nothing Then Return
         ' The budget item id is stored in C_Conto, not in C_gruppoMastro.
         C_Conto = CDbl(DataBItem.SelectedValue)
-        DataBItem.Text = DataBItem.SelectedItem.ToString
+        DataBItem.Text = DataBItem.GetItemText(DataBItem.SelectedItem)
         VisualizzaFiltri()
     End Sub
     Private Sub DataContatti_Enter(eventSender As Object, eventArgs As EventArgs) Handles DataContatti.Enter
@@ -164,7 +164,7 @@ acapo:
         End If
         ' The badge is looked up only when IsNt(C_Fornitore) is false. Otherwise it stays empty.
         C_Fornitore = CDbl(DataContatti.SelectedValue)
-        DataContatti.Text = DataContatti.SelectedItem.ToString
+        DataContatti.Text = DataContatti.GetItemText(DataContatti.SelectedItem)
         On Error Resume Next
         C_Badge = ""
         If Not IsNt(C_Fornitore) Then
@@ -235,7 +235,7 @@ acapo:
     Private Sub DataConti_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles DataConti.SelectionChangeCommitted
         If DataConti.SelectedValue Is Nothing Then Return
         C_gruppoMastro = CDbl(DataConti.SelectedValue)
-        DataConti.Text = DataConti.SelectedItem.ToString
+        DataConti.Text = DataConti.GetItemText(DataConti.SelectedItem)
         VisualizzaFiltri()
         DataCombo1.Focus()
     End Sub
@@ -263,7 +263,7 @@ acapo:
 	Private Sub DCTipo1_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DcTipo1.SelectionChangeCommitted
 		If DcTipo1.SelectedValue Is Nothing Then Return
 		C_tipo = DcTipo1.SelectedValue
-		DcTipo1.Text = DcTipo1.SelectedItem.ToString
+		DcTipo1.Text = DcTipo1.GetItemText(DcTipo1.SelectedItem)
 		CaricaIdFornitori()
 		VisualizzaFiltri()
 	End Sub
@@ -308,7 +308,7 @@ acapo:
     Private Sub DataCombo1_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles DataCombo1.SelectionChangeCommitted
         If DataCombo1.SelectedValue Is Nothing Then Return
         C_Progetto = CDbl(DataCombo1.SelectedValue)
-        DataCombo1.Text = DataCombo1.SelectedItem.ToString
+        DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem)
         CaricaBItem()
         DataBItem.Focus()
     End Sub

@@ -17,7 +17,7 @@ Partial Friend Class EsportaInExcel
         ' C_Valuta holds the id behind the chosen description. F_Filtra reads it whenever the
         ' filters are rebuilt.
         C_Valuta = DCValute.SelectedValue
-        DCValute.Text = DCValute.SelectedItem.ToString
+        DCValute.Text = DCValute.GetItemText(DCValute.SelectedItem)
         VisualizzaFiltri()
         DataCombo1.Focus()
     End Sub

@@ -42,7 +42,7 @@ Friend Class FattureAnticipo
 	Private Sub DataCombo1_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataCombo1.SelectionChangeCommitted
 		If DataCombo1.SelectedValue Is Nothing Then Exit Sub
         Id_ContoBanca = DataCombo1.SelectedValue
-        DataCombo1.Text = DataCombo1.SelectedItem.ToString
+        DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem)
         CalcolaTotale()
         Data.Focus()
 	End Sub

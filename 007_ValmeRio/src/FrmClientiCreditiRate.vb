@@ -219,7 +219,7 @@ Errore:
 			' If the instalment has no IdDebito, C_Debito keeps its previous value and the invoice
 			' fields below follow that one.
 			C_Riga = DcDebito.SelectedValue
-			DcDebito.Text = DcDebito.SelectedItem.ToString()
+			DcDebito.Text = DcDebito.GetItemText(DcDebito.SelectedItem)
 			If IsNt(C_Riga) Then
 				Exit Sub
 			End If
@@ -334,7 +334,7 @@ Errore:
 		' This IdTransazione is the partitadoppia entry written into the payment's idtransazione
 		' on save.
 		C_transazione = DcPn.SelectedValue
-		DcPn.Text = DcPn.SelectedItem.ToString()
+		DcPn.Text = DcPn.GetItemText(DcPn.SelectedItem)
 		DataPagato.Focus()
 
 	End Sub

@@ -628,7 +628,7 @@ eroreexport:
         ' The selected contract kind becomes the filter, then focus moves on to the customer
         ' choice.
         C_TipoAnagrafica = DataCombo1.SelectedValue
-        DataCombo1.Text = DataCombo1.SelectedItem.ToString
+        DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem)
         Ridimensiona()
         DataCombo2.Focus()
         Cursor = System.Windows.Forms.Cursors.Default
@@ -646,7 +646,7 @@ eroreexport:
     Private Sub DataCombo2_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles DataCombo2.SelectionChangeCommitted
         If DataCombo2.SelectedValue Is Nothing = True Then Exit Sub
         Id_Cliente = DataCombo2.SelectedValue
-        DataCombo2.Text = DataCombo2.SelectedItem.ToString
+        DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
         Ridimensiona()
     End Sub
 

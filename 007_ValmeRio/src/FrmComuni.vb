@@ -58,7 +58,7 @@ Friend Class FrmComuni
 		Else
 			C_Stato = DataCombo1.SelectedValue
 		End If
-		DataCombo1.Text = DataCombo1.SelectedItem.ToString
+		DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem)
         CmdSave.Focus()
 	End Sub
 

@@ -82,7 +82,7 @@ Friend Class FrmDatiAzienda
             Exit Sub
         Else
             C_incasso = DCPagamento1.SelectedValue
-            DCPagamento1.Text = DCPagamento1.SelectedItem.ToString
+            DCPagamento1.Text = DCPagamento1.GetItemText(DCPagamento1.SelectedItem)
             DCPagamento2.Focus()
         End If
     End Sub
@@ -124,7 +124,7 @@ Friend Class FrmDatiAzienda
             Exit Sub
         Else
             C_Pagamento = DCPagamento2.SelectedValue
-            DCPagamento2.Text = DCPagamento2.SelectedItem.ToString
+            DCPagamento2.Text = DCPagamento2.GetItemText(DCPagamento2.SelectedItem)
             Me.Codice_fiscale.Focus()
         End If
 
@@ -158,7 +158,7 @@ Friend Class FrmDatiAzienda
         Else
             C_Id = 0
             C_Id = DataCombo1.SelectedValue
-            DataCombo1.Text = DataCombo1.SelectedItem.ToString
+            DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem)
             Call Cap.Focus()
         End If
     End Sub
@@ -179,7 +179,7 @@ Friend Class FrmDatiAzienda
             Exit Sub
         Else
             C_Stato = DcStati.SelectedValue
-            DcStati.Text = DcStati.SelectedItem.ToString
+            DcStati.Text = DcStati.GetItemText(DcStati.SelectedItem)
         End If
     End Sub
     Private Sub DataCombo1_KeyPress(ByVal eventSender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DataCombo1.KeyPress

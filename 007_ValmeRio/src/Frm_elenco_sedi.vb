@@ -791,7 +791,7 @@ L1:         MsgBox(Err.Description)
 	Private Sub DataArea_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataArea.SelectionChangeCommitted
 		If DataArea.SelectedValue Is Nothing Then Exit Sub
 		C_Area = DataArea.SelectedValue
-		DataArea.Text = DataArea.SelectedItem.ToString
+		DataArea.Text = DataArea.GetItemText(DataArea.SelectedItem)
 		DataSede2.Focus()
 
 		RidimensionaCoord()
@@ -888,7 +888,7 @@ L1:         MsgBox(Err.Description)
            If DataSede2.SelectedValue Is Nothing Then Exit Sub
            C_SedeP = DataSede2.SelectedValue
 		' The list text carries the country too, so it is replaced with the city alone.
-		DataSede2.Text = DataSede2.SelectedItem.ToString
+		DataSede2.Text = DataSede2.GetItemText(DataSede2.SelectedItem)
 
            If Not IsNt(C_SedeP) Then
                DataSede2.Text = CaricaValore("elencosedi", "città", "idsede", C_SedeP)

@@ -482,7 +482,7 @@ Partial Friend Class GestioneBustePagaLocoCorrezione_14
 	Private Sub DataCombo1_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataCombo1.SelectionChangeCommitted
 		If DataCombo1.SelectedValue Is Nothing Then Exit Sub
 		C_Contatto = DataCombo1.SelectedValue
-		DataCombo1.Text = DataCombo1.SelectedItem.ToString
+		DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem)
 		
 		If IsNothing.IsNt(C_Contatto) = False Then
 			

@@ -324,7 +324,7 @@ Friend Class GestioneBustePagaLocoPagOneriLocali
 			Exit Sub
 		End If
 		c_Irpef = CDbl(DCIrpef.SelectedValue)
-		dcIrpef.Text = dcIrpef.SelectedItem.ToString
+		dcIrpef.Text = dcIrpef.GetItemText(dcIrpef.SelectedItem)
 		ComboSede.Focus()
 	End Sub
 	Private Sub DCIrpef_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DCIrpef.Enter
@@ -344,7 +344,7 @@ Friend Class GestioneBustePagaLocoPagOneriLocali
             Exit Sub
         End If
         C_contoCp = CInt(Me.DCBanca.SelectedValue)
-        DCBanca.Text = DCBanca.SelectedItem.ToString
+        DCBanca.Text = DCBanca.GetItemText(DCBanca.SelectedItem)
         If IsNt(C_contoCp) Then
             DCBanca.Focus()
         Else
@@ -368,7 +368,7 @@ Friend Class GestioneBustePagaLocoPagOneriLocali
             Exit Sub
         End If
         C_Sede = CDbl(Me.ComboSede.SelectedValue)
-        ComboSede.Text = ComboSede.SelectedItem.ToString
+        ComboSede.Text = ComboSede.GetItemText(ComboSede.SelectedItem)
         If IsNt(C_Sede) Then
         Else
             ' When UsaSedeAmm is false, the admin office is never asked for and always mirrors the
@@ -441,7 +441,7 @@ Friend Class GestioneBustePagaLocoPagOneriLocali
             Exit Sub
         End If
         C_SedeAmm = CDbl(Me.ComboSedeAmm.SelectedValue)
-        ComboSedeAmm.Text = ComboSedeAmm.SelectedItem.ToString
+        ComboSedeAmm.Text = ComboSedeAmm.GetItemText(ComboSedeAmm.SelectedItem)
         If IsNt(C_SedeAmm) Then
         Else
             If IsNt(C_contoCp) Then
@@ -551,7 +551,7 @@ Friend Class GestioneBustePagaLocoPagOneriLocali
 			
 		End If
 		C_valutaPagamento = CDbl(Me.DataCombo3.SelectedValue)
-		DataCombo3.Text = DataCombo3.SelectedItem.ToString
+		DataCombo3.Text = DataCombo3.GetItemText(DataCombo3.SelectedItem)
 		If IsNt(C_valutaPagamento) = False Then
 			Acconti.Enabled = True
 			Acconti.Focus()
@@ -638,7 +638,7 @@ Friend Class GestioneBustePagaLocoPagOneriLocali
             Exit Sub
         Else
             C_Progetto = DcProgetto.SelectedValue
-            DcProgetto.Text = DcProgetto.SelectedItem.ToString
+            DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
             If IsNt(C_Progetto) = False Then
                 CaricaConti()
                 Cursor = System.Windows.Forms.Cursors.AppStarting

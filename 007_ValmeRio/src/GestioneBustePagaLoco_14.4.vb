@@ -40,7 +40,7 @@ Err_Parametri:
 		If DCBItem.SelectedValue Is Nothing Then Exit Sub
 
 		Cd_conto = DCBItem.SelectedValue
-		DCBItem.Text = DCBItem.SelectedItem.ToString()
+		DCBItem.Text = DCBItem.GetItemText(DCBItem.SelectedItem)
 
 		' Once a budget line is chosen, its name, its budget and its amount spent are all
 		' refreshed together. Saldo1 depends on the project already chosen in Cd_Progetto.
@@ -156,7 +156,7 @@ Err_Parametri:
 		If DcBanca.SelectedValue Is Nothing Then Exit Sub
 
 		C_contoCp = DcBanca.SelectedValue
-		DcBanca.Text = DcBanca.SelectedItem.ToString()
+		DcBanca.Text = DcBanca.GetItemText(DcBanca.SelectedItem)
 
 		If IsNothing.IsNt(C_contoCp) Then Exit Sub
 		Advance.Focus()
@@ -223,7 +223,7 @@ Err_Parametri:
 		If DCProgetto.SelectedValue Is Nothing Then Exit Sub
 
 		Cd_Progetto = DCProgetto.SelectedValue
-		DCProgetto.Text = DCProgetto.SelectedItem.ToString()
+		DCProgetto.Text = DCProgetto.GetItemText(DCProgetto.SelectedItem)
 
 		' A new project clears any earlier customisation before the budget lines are reloaded for
 		' it.
@@ -317,7 +317,7 @@ Err_Parametri:
 		If DCSede.SelectedValue Is Nothing Then Exit Sub
 
 		C_SedeCompetenza = DCSede.SelectedValue
-		DCSede.Text = DCSede.SelectedItem.ToString()
+		DCSede.Text = DCSede.GetItemText(DCSede.SelectedItem)
 
 		If IsNothing.IsNt(C_SedeCompetenza) Then
 			Exit Sub
@@ -471,7 +471,7 @@ Err_Parametri:
 		If DCSedeAmm.SelectedValue Is Nothing Then Exit Sub
 
 		C_SedeAmm = DCSedeAmm.SelectedValue
-		DCSedeAmm.Text = DCSedeAmm.SelectedItem.ToString()
+		DCSedeAmm.Text = DCSedeAmm.GetItemText(DCSedeAmm.SelectedItem)
 
 		If IsNothing.IsNt(C_SedeAmm) Then
 			Exit Sub

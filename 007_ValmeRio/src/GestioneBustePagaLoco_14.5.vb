@@ -293,7 +293,7 @@ Partial Friend Class GestioneBustePagaLoco_14
         If DcContatti.SelectedValue Is Nothing Then Exit Sub
         ' Choosing an employee loads the badge and both accounts and unlocks the slip date.
         C_Contatto = CDbl(DcContatti.SelectedValue)
-        DcContatti.Text = DcContatti.SelectedItem.ToString
+        DcContatti.Text = DcContatti.GetItemText(DcContatti.SelectedItem)
         If Not IsNt(C_Contatto) Then
             N_Badge = F_Badge(C_Contatto)
             Id_Badge = C_Contatto
@@ -405,7 +405,7 @@ Partial Friend Class GestioneBustePagaLoco_14
     Private Sub DcValuta_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles DcValuta.SelectionChangeCommitted
         If DcValuta.SelectedValue Is Nothing Then Exit Sub
         C_Valuta = CDbl(DcValuta.SelectedValue)
-        DcValuta.Text = DcValuta.SelectedItem.ToString
+        DcValuta.Text = DcValuta.GetItemText(DcValuta.SelectedItem)
         If Not IsNt(C_Valuta) Then
             Eurodepositi.Enabled = True
             Eurodepositi.Focus()

@@ -317,7 +317,7 @@ exit_:
         Else
 
             C_sede = CDbl(DCSede.SelectedValue)
-            DCSede.Text = DCSede.SelectedItem.ToString
+            DCSede.Text = DCSede.GetItemText(DCSede.SelectedItem)
             DataInizio.Focus()
         End If
 

@@ -71,7 +71,7 @@ Err_Renamed:
 			Exit Sub
 		End If
 		Id_Valuta = DCValute.SelectedValue
-		DCValute.Text = DCValute.SelectedItem.ToString
+		DCValute.Text = DCValute.GetItemText(DCValute.SelectedItem)
 		Cursor = System.Windows.Forms.Cursors.Default
 		' Empty period bounds are taken from DataAvvio and DataClose before the view is built.
 		If IsNothing.IsNt(DataInizio.Text) Then

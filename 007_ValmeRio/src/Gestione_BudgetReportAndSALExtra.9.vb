@@ -182,7 +182,7 @@ Lsegnalibro:
 			Exit Sub
 		End If
 		C_sede = DCSede.SelectedValue
-		DCSede.Text = CStr(DCSede.SelectedItem.ToString)
+		DCSede.Text = CStr(DCSede.GetItemText(DCSede.SelectedItem))
 		If IsNt(C_sede) Then Exit Sub
 		' CaricaNumero runs before Ridimensiona because the grid query reads the start number in
 		' TextBox1.
@@ -220,7 +220,7 @@ Lsegnalibro:
 			Exit Sub
 		End If
 		C_conto = DCBItem.SelectedValue
-		DCBItem.Text = CStr(DCBItem.SelectedItem.ToString)
+		DCBItem.Text = CStr(DCBItem.GetItemText(DCBItem.SelectedItem))
 		If IsNt(C_conto) = False Then
 			DCBItem.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_conto)
 			DataInCover.Focus()

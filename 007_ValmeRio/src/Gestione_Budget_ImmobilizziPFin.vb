@@ -60,7 +60,7 @@ Friend Class Gestione_Budget_ImmobilizziPFin
     Private Sub DCSede_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DCSede.SelectionChangeCommitted
         If DCSede.SelectedValue Is Nothing Then Exit Sub
         C_Sede = DCSede.SelectedValue
-        DCSede.Text = DCSede.SelectedItem.ToString
+        DCSede.Text = DCSede.GetItemText(DCSede.SelectedItem)
         If Not (IsNt(C_Sede)) Then
             DescrizioneAttività.Focus()
         End If
@@ -120,7 +120,7 @@ Friend Class Gestione_Budget_ImmobilizziPFin
     Private Sub DataCombo4_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DataCombo4.SelectionChangeCommitted
         If DataCombo4.SelectedValue Is Nothing Then Exit Sub
         C_Valuta = DataCombo4.SelectedValue
-        DataCombo4.Text = DataCombo4.SelectedItem.ToString
+        DataCombo4.Text = DataCombo4.GetItemText(DataCombo4.SelectedItem)
         ' Only for currency 1001 is the rate forced. For other currencies the rate already typed
         ' is kept and only reformatted.
         If C_Valuta = 1001 Then
@@ -645,7 +645,7 @@ Friend Class Gestione_Budget_ImmobilizziPFin
         If DCConto.SelectedValue Is Nothing Then Exit Sub
 
         C_BItem = DCConto.SelectedValue
-        DCConto.Text = DCConto.SelectedItem.ToString
+        DCConto.Text = DCConto.GetItemText(DCConto.SelectedItem)
         Ridimensiona()
         DCSede.Focus()
     End Sub
@@ -656,7 +656,7 @@ Friend Class Gestione_Budget_ImmobilizziPFin
     Private Sub DCPagamento_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DCPagamento.SelectionChangeCommitted
         If DCPagamento.SelectedValue Is Nothing Then Exit Sub
         C_Pagamento = DCPagamento.SelectedValue
-        DCPagamento.Text = DCPagamento.SelectedItem.ToString
+        DCPagamento.Text = DCPagamento.GetItemText(DCPagamento.SelectedItem)
         SalvataggioDettagli()
     End Sub
 

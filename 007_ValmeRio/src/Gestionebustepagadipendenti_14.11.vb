@@ -150,7 +150,7 @@ Partial Friend Class Gestionebustepagadipendenti_14
             C_ProgettoRendicontoOld = C_ProgettoRendiconto
             TitoloOld = DcProgetto.Text
             C_ProgettoRendiconto = DcProgetto.SelectedValue
-            DcProgetto.Text = DcProgetto.SelectedItem.ToString
+            DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
 
             If Not IsNt(C_ProgettoRendiconto) Then
                 ' Here the slip date is passed as both dates. The KeyPress path passes the

@@ -371,7 +371,7 @@ Partial Friend Class Gestionebustepagadipendenti_14
         ' A commit with no value is ignored, leaving Cd_conto unchanged.
         If DCBItem.SelectedValue Is Nothing Then Exit Sub
         Cd_conto = DCBItem.SelectedValue
-        DCBItem.Text = DCBItem.SelectedItem.ToString
+        DCBItem.Text = DCBItem.GetItemText(DCBItem.SelectedItem)
         ' This restores the normal background after a failed project check has coloured the combo
         ' red.
         DCBItem.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
@@ -508,7 +508,7 @@ Partial Friend Class Gestionebustepagadipendenti_14
 
         If Not DCIrpef0.SelectedValue Is Nothing Then
             ArrContoIrpef0 = DCIrpef0.SelectedValue
-            DCIrpef0.Text = DCIrpef0.SelectedItem.ToString
+            DCIrpef0.Text = DCIrpef0.GetItemText(DCIrpef0.SelectedItem)
 
             ' The index 0 matches this combo. ArrContoIrpef0 must be set before the save.
             SalvataggioIrpefTemp(0)

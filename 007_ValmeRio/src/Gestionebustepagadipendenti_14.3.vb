@@ -70,7 +70,7 @@ Partial Friend Class Gestionebustepagadipendenti_14
         ArrContoIrpef1 = CDbl(DCIrpef1.SelectedValue)
         ' Puts the item's text back into the edit portion so the shown name matches the stored
         ' account.
-        DCIrpef1.Text = DCIrpef1.SelectedItem.ToString
+        DCIrpef1.Text = DCIrpef1.GetItemText(DCIrpef1.SelectedItem)
         SalvataggioIrpefTemp(1)
         ImpIrpef1.Focus()
     End Sub
@@ -118,7 +118,7 @@ Partial Friend Class Gestionebustepagadipendenti_14
     Private Sub DCIrpef2_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles DCIrpef2.SelectionChangeCommitted
         If DCIrpef2.SelectedValue Is Nothing Then Return
         ArrContoIrpef2 = CDbl(DCIrpef2.SelectedValue)
-        DCIrpef2.Text = DCIrpef2.SelectedItem.ToString
+        DCIrpef2.Text = DCIrpef2.GetItemText(DCIrpef2.SelectedItem)
         SalvataggioIrpefTemp(2)
         ImpIrpef2.Focus()
     End Sub
@@ -164,7 +164,7 @@ Partial Friend Class Gestionebustepagadipendenti_14
     Private Sub DCIrpef3_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles DCIrpef3.SelectionChangeCommitted
         If DCIrpef3.SelectedValue Is Nothing Then Return
         ArrContoIrpef3 = CDbl(DCIrpef3.SelectedValue)
-        DCIrpef3.Text = DCIrpef3.SelectedItem.ToString
+        DCIrpef3.Text = DCIrpef3.GetItemText(DCIrpef3.SelectedItem)
         SalvataggioIrpefTemp(3)
         ImpIrpef3.Focus()
     End Sub
@@ -210,7 +210,7 @@ Partial Friend Class Gestionebustepagadipendenti_14
     Private Sub DCIrpef4_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles DCIrpef4.SelectionChangeCommitted
         If DCIrpef4.SelectedValue Is Nothing Then Return
         ArrContoIrpef4 = CDbl(DCIrpef4.SelectedValue)
-        DCIrpef4.Text = DCIrpef4.SelectedItem.ToString
+        DCIrpef4.Text = DCIrpef4.GetItemText(DCIrpef4.SelectedItem)
         SalvataggioIrpefTemp(4)
         ImpIrpef4.Focus()
     End Sub
@@ -256,7 +256,7 @@ Partial Friend Class Gestionebustepagadipendenti_14
     Private Sub DCIrpef5_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles DCIrpef5.SelectionChangeCommitted
         If DCIrpef5.SelectedValue Is Nothing Then Return
         ArrContoIrpef5 = CDbl(DCIrpef5.SelectedValue)
-        DCIrpef5.Text = DCIrpef5.SelectedItem.ToString
+        DCIrpef5.Text = DCIrpef5.GetItemText(DCIrpef5.SelectedItem)
         SalvataggioIrpefTemp(5)
         ImpIrpef5.Focus()
     End Sub
@@ -302,7 +302,7 @@ Partial Friend Class Gestionebustepagadipendenti_14
     Private Sub DCIrpef6_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles DCIrpef6.SelectionChangeCommitted
         If DCIrpef6.SelectedValue Is Nothing Then Return
         ArrContoIrpef6 = CDbl(DCIrpef6.SelectedValue)
-        DCIrpef6.Text = DCIrpef6.SelectedItem.ToString
+        DCIrpef6.Text = DCIrpef6.GetItemText(DCIrpef6.SelectedItem)
         SalvataggioIrpefTemp(6)
         ImpIrpef6.Focus()
     End Sub
@@ -348,7 +348,7 @@ Partial Friend Class Gestionebustepagadipendenti_14
     Private Sub DCIrpef7_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles DCIrpef7.SelectionChangeCommitted
         If DCIrpef7.SelectedValue Is Nothing Then Return
         ArrContoIrpef7 = CDbl(DCIrpef7.SelectedValue)
-        DCIrpef7.Text = DCIrpef7.SelectedItem.ToString
+        DCIrpef7.Text = DCIrpef7.GetItemText(DCIrpef7.SelectedItem)
         SalvataggioIrpefTemp(7)
         ImpIrpef7.Focus()
     End Sub
@@ -460,7 +460,7 @@ Partial Friend Class Gestionebustepagadipendenti_14
             Exit Sub
         End If
         C_SedeCompetenza = ComboSede.SelectedValue
-        ComboSede.Text = ComboSede.SelectedItem.ToString
+        ComboSede.Text = ComboSede.GetItemText(ComboSede.SelectedItem)
         If Not IsNothing.IsNt(C_SedeCompetenza) Then
             If IsNothing.IsNt(C_SedeAmm) Then
                 C_SedeAmm = C_SedeCompetenza
@@ -507,7 +507,7 @@ Partial Friend Class Gestionebustepagadipendenti_14
             Exit Sub
         End If
         C_SedeAmm = ComboSedeAmm.SelectedValue
-        ComboSedeAmm.Text = ComboSedeAmm.SelectedItem.ToString
+        ComboSedeAmm.Text = ComboSedeAmm.GetItemText(ComboSedeAmm.SelectedItem)
         ' Moves on only if the committed value is actually set, which keeps the same rule as the
         ' KeyPress path.
         If Not IsNothing.IsNt(C_SedeAmm) Then

@@ -193,7 +193,7 @@ Partial Class Gestionebustepagadipendenti_14
         If DataCombo1.SelectedValue Is Nothing Then Exit Sub
         C_Contatto = DataCombo1.SelectedValue()
 
-        DataCombo1.Text = DataCombo1.SelectedItem.ToString
+        DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem)
 
         If IsNt(C_Contatto) Then Exit Sub
         ArrContoIrpef0 = FF_Irpef(C_Contatto)

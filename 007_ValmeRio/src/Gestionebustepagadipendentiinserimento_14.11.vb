@@ -210,7 +210,7 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
 	Private Sub DcProgetto_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DcProgetto.SelectionChangeCommitted
 		If DcProgetto.SelectedValue Is Nothing Then Exit Sub
 		C_ProgettoRendiconto = DcProgetto.SelectedValue
-		DcProgetto.Text = DcProgetto.SelectedItem.ToString
+		DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
 		On Error Resume Next
 		If IsNt(C_ProgettoRendiconto) = False Then
 			' The bill date is passed as both start and end of the range checked against the

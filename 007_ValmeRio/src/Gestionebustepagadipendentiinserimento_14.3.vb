@@ -156,7 +156,7 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
 
 		Cd_conto = DCBItem.SelectedValue
 
-		DCBItem.Text = DCBItem.SelectedItem.ToString
+		DCBItem.Text = DCBItem.GetItemText(DCBItem.SelectedItem)
 
 		DCBItem.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
 		' The linked expense account is loaded before the amount field opens, so any amount
@@ -271,7 +271,7 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
 
 		C_SedeCompetenza = ComboSede.SelectedValue
 
-		ComboSede.Text = ComboSede.SelectedItem.ToString
+		ComboSede.Text = ComboSede.GetItemText(ComboSede.SelectedItem)
 
 		Prepara_inserimento()
 		' The administrative office is filled from the office of competence only when it is empty.
@@ -313,7 +313,7 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
 
 		C_SedeAmm = ComboSedeAmm.SelectedValue
 
-		ComboSedeAmm.Text = ComboSedeAmm.SelectedItem.ToString
+		ComboSedeAmm.Text = ComboSedeAmm.GetItemText(ComboSedeAmm.SelectedItem)
 
 		If Not IsNothing.IsNt(C_SedeAmm) Then
 			NrPr.Focus()

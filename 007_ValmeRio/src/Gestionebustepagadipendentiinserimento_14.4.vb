@@ -13,7 +13,7 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
 	Private Sub DataCombo1_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataCombo1.SelectionChangeCommitted
 		If DataCombo1.SelectedValue Is Nothing Then Exit Sub
 		C_Contatto = CDbl(DataCombo1.SelectedValue)
-		DataCombo1.Text = DataCombo1.SelectedItem.ToString()
+		DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem)
 		If Not IsNothing.IsNt(C_Contatto) Then
 			'************************************************
 			'*   prelevo i conti Irpef del contatto         *

@@ -100,7 +100,7 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
         With DCIrpef0
             If Information.IsNothing(.SelectedValue) Then Exit Sub
             ArrContoIrpef0 = .SelectedValue
-            .Text = .SelectedItem.ToString
+            .Text = .GetItemText(.SelectedItem)
             SalvataggioIrpefTemp(0)
             ImpIrpef0.Focus()
         End With
@@ -176,7 +176,7 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
         With DCIrpef1
             If Information.IsNothing(.SelectedValue) Then Exit Sub
             ArrContoIrpef1 = .SelectedValue
-            .Text = .SelectedItem.ToString
+            .Text = .GetItemText(.SelectedItem)
             SalvataggioIrpefTemp(1)
             ImpIrpef1.Focus()
         End With
@@ -230,7 +230,7 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
         With DCIrpef2
             If Information.IsNothing(.SelectedValue) Then Exit Sub
             ArrContoIrpef2 = .SelectedValue
-            .Text = .SelectedItem.ToString
+            .Text = .GetItemText(.SelectedItem)
             SalvataggioIrpefTemp(2)
             ImpIrpef2.Focus()
         End With
@@ -285,7 +285,7 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
         With DCIrpef3
             If Information.IsNothing(.SelectedValue) Then Exit Sub
             ArrContoIrpef3 = .SelectedValue
-            .Text = .SelectedItem.ToString
+            .Text = .GetItemText(.SelectedItem)
             SalvataggioIrpefTemp(3)
             ImpIrpef3.Focus()
         End With
@@ -340,7 +340,7 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
         With DCIrpef4
             If Information.IsNothing(.SelectedValue) Then Exit Sub
             ArrContoIrpef4 = .SelectedValue
-            .Text = .SelectedItem.ToString
+            .Text = .GetItemText(.SelectedItem)
             SalvataggioIrpefTemp(4)
             ImpIrpef4.Focus()
         End With
@@ -395,7 +395,7 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
         With DCIrpef5
             If Information.IsNothing(.SelectedValue) Then Exit Sub
             ArrContoIrpef5 = .SelectedValue
-            .Text = .SelectedItem.ToString
+            .Text = .GetItemText(.SelectedItem)
             SalvataggioIrpefTemp(5)
             ImpIrpef5.Focus()
         End With
@@ -450,7 +450,7 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
         With DCIrpef6
             If Information.IsNothing(.SelectedValue) Then Exit Sub
             ArrContoIrpef6 = .SelectedValue
-            .Text = .SelectedItem.ToString
+            .Text = .GetItemText(.SelectedItem)
             SalvataggioIrpefTemp(6)
             ImpIrpef6.Focus()
         End With

@@ -69,7 +69,7 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
         ' SelectedValue is kept as the account id; the visible text is replaced with the item's
         ' string.
         ArrContoIrpef7 = DCIrpef7.SelectedValue
-        DCIrpef7.Text = DCIrpef7.SelectedItem.ToString
+        DCIrpef7.Text = DCIrpef7.GetItemText(DCIrpef7.SelectedItem)
         SalvataggioIrpefTemp(7)
         ImpIrpef7.Focus()
     End Sub

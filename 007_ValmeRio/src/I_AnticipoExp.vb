@@ -328,7 +328,7 @@ chiudi:
             End If
 
             C_ProgettoRendiconto = .SelectedValue
-            DcProgettoL.Text = .SelectedItem.ToString()
+            DcProgettoL.Text = .GetItemText(.SelectedItem)
             If C_ProgettoRendiconto > 10000001 Then
 
                 'controlla se la data è ancora aperta al progetto
@@ -483,7 +483,7 @@ chiudi:
 
             C_ContoCassa = .SelectedValue
 
-            DCBItem.Text = .SelectedItem.ToString()
+            DCBItem.Text = .GetItemText(.SelectedItem)
 
             Description.Focus()
         End With
@@ -510,7 +510,7 @@ chiudi:
                 Exit Sub
             End If
             C_SedeC = .SelectedValue
-            DCSede.Text = .SelectedItem.ToString()
+            DCSede.Text = .GetItemText(.SelectedItem)
             If IsNt(C_SedeAmm) And Not IsNt(C_SedeC) Then
                 C_SedeAmm = C_SedeC
                 DCSedeAmm.Text = CaricaValore("elencosedi", "città", "idsede", C_SedeAmm)
@@ -584,7 +584,7 @@ chiudi:
             C_SedeAmm = Me.DCSedeAmm.SelectedValue
 
 
-            Me.DCSedeAmm.Text = Me.DCSedeAmm.SelectedItem.ToString()
+            Me.DCSedeAmm.Text = Me.DCSedeAmm.GetItemText(Me.DCSedeAmm.SelectedItem)
 
             If Not IsNt(C_SedeAmm) Then
                 DCBItem.Focus()
@@ -722,7 +722,7 @@ chiudi:
                 Exit Sub
             End If
             C_Valuta_2 = .SelectedValue
-            Me.DataCombo3.Text = .SelectedItem.ToString()
+            Me.DataCombo3.Text = .GetItemText(.SelectedItem)
             grossbirr.Focus()
         End With
     End Sub

@@ -448,7 +448,7 @@ Partial Friend Class I_Contratto
     ' The id is stored before the text is set, so the id and the shown name come from the same
     ' item.
     C_ContoAd = Data3.SelectedValue
-    Data3.Text = Data3.SelectedItem.ToString
+    Data3.Text = Data3.GetItemText(Data3.SelectedItem)
     ContributoEf.Focus()
   End Sub
 
@@ -472,7 +472,7 @@ Partial Friend Class I_Contratto
     End If
     On Error Resume Next
     C_ContoDCp = Data4.SelectedValue
-    Data4.Text = Data4.SelectedItem.ToString
+    Data4.Text = Data4.GetItemText(Data4.SelectedItem)
     Data5.Focus()
   End Sub
 
@@ -499,7 +499,7 @@ Partial Friend Class I_Contratto
     End If
     On Error Resume Next
     C_ContattoP = Data5.SelectedValue
-    Data5.Text = Data5.SelectedItem.ToString
+    Data5.Text = Data5.GetItemText(Data5.SelectedItem)
     Data6.Focus()
   End Sub
 
@@ -544,7 +544,7 @@ Partial Friend Class I_Contratto
     End If
     On Error Resume Next
     C_ContoACp = Data6.SelectedValue
-    Data6.Text = Data6.SelectedItem.ToString
+    Data6.Text = Data6.GetItemText(Data6.SelectedItem)
     ContributoCP.Focus()
   End Sub
 
@@ -570,7 +570,7 @@ Partial Friend Class I_Contratto
     End If
     On Error Resume Next
     C_ContoDA = Data7.SelectedValue
-    Data7.Text = Data7.SelectedItem.ToString
+    Data7.Text = Data7.GetItemText(Data7.SelectedItem)
     Data8.Focus()
   End Sub
 
@@ -596,7 +596,7 @@ Partial Friend Class I_Contratto
     End If
     On Error Resume Next
     C_ContattoA = Data8.SelectedValue
-    Data8.Text = Data8.SelectedItem.ToString
+    Data8.Text = Data8.GetItemText(Data8.SelectedItem)
     Data9.Focus()
   End Sub
 End Class

@@ -57,7 +57,7 @@ Partial Friend Class I_Contratto
             ' Under Resume Next, a failed conversion to Double skips this line, and the field
             ' keeps its previous id.
             C_ContoAA = Data9.SelectedValue
-            Data9.Text = Data9.SelectedItem.ToString
+            Data9.Text = Data9.GetItemText(Data9.SelectedItem)
             ' Focus order on this side: credit account, then the amount box.
             ContributoAL.Focus()
         End If
@@ -84,7 +84,7 @@ Partial Friend Class I_Contratto
             On Error Resume Next
             ' Focus chain: debit account, credit account, then the ContributoOngV amount.
             C_ContoDOv = Data10.SelectedValue
-            Data10.Text = Data10.SelectedItem.ToString
+            Data10.Text = Data10.GetItemText(Data10.SelectedItem)
             Data11.Focus()
         End If
     End Sub
@@ -109,7 +109,7 @@ Partial Friend Class I_Contratto
         Else
             On Error Resume Next
             C_ContoAOv = Data11.SelectedValue
-            Data11.Text = Data11.SelectedItem.ToString
+            Data11.Text = Data11.GetItemText(Data11.SelectedItem)
             ContributoOngV.Focus()
         End If
     End Sub
@@ -135,7 +135,7 @@ Partial Friend Class I_Contratto
             On Error Resume Next
             ' Focus chain: debit account, credit account, then Command1.
             C_ContoDO = Data12.SelectedValue
-            Data12.Text = Data12.SelectedItem.ToString
+            Data12.Text = Data12.GetItemText(Data12.SelectedItem)
             Data13.Focus()
         End If
     End Sub
@@ -160,7 +160,7 @@ Partial Friend Class I_Contratto
         Else
             On Error Resume Next
             C_ContoAO = Data13.SelectedValue
-            Data13.Text = Data13.SelectedItem.ToString
+            Data13.Text = Data13.GetItemText(Data13.SelectedItem)
             Command1.Focus()
         End If
     End Sub
@@ -205,7 +205,7 @@ Partial Friend Class I_Contratto
             On Error Resume Next
             ' Focus chain: debit account, contact, then the credit account.
             C_ContoDd = Data1.SelectedValue
-            Data1.Text = Data1.SelectedItem.ToString
+            Data1.Text = Data1.GetItemText(Data1.SelectedItem)
             Data2.Focus()
         End If
     End Sub
@@ -230,7 +230,7 @@ Partial Friend Class I_Contratto
         'GESTIONE ENTER = TAB
         On Error Resume Next
         C_ContattoD = Data2.SelectedValue
-        Data2.Text = Data2.SelectedItem.ToString
+        Data2.Text = Data2.GetItemText(Data2.SelectedItem)
         ' The debit account is taken from the contact when no account is set. An account that is
         ' already set is replaced only when F_Anagrafica accepts it.
         If Not IsNt(C_ContattoD) Then
@@ -295,7 +295,7 @@ Partial Friend Class I_Contratto
 	Private Sub DataCombo3_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DataCombo3.SelectionChangeCommitted
         If DataCombo3.SelectedValue Is Nothing Then Exit Sub
         C_Valuta = DataCombo3.SelectedValue
-        DataCombo3.Text = DataCombo3.SelectedItem.ToString
+        DataCombo3.Text = DataCombo3.GetItemText(DataCombo3.SelectedItem)
         ' Contratto is enabled only here and in the Enter/Tab handler, once a currency id is set.
         If Not IsNt(C_Valuta) And IsNumeric(C_Valuta) Then
             Contratto.Enabled = True

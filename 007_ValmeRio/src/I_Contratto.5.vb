@@ -28,7 +28,7 @@ Partial Friend Class I_Contratto
         End If
 
         C_Progetto = DcProgetto.SelectedValue
-        DcProgetto.Text = DcProgetto.SelectedItem.ToString
+        DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
 
         If Not IsNt(C_Progetto) Then
 
@@ -86,7 +86,7 @@ Partial Friend Class I_Contratto
 
     Private Sub ComboSede_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles ComboSede.SelectionChangeCommitted
         If ComboSede.SelectedValue Is Nothing Then Exit Sub
-        ComboSede.Text = ComboSede.SelectedItem.ToString
+        ComboSede.Text = ComboSede.GetItemText(ComboSede.SelectedItem)
     End Sub
 
     Private Sub ComboSede_KeyPress(ByVal eventSender As Object, ByVal e As KeyPressEventArgs) Handles ComboSede.KeyPress
@@ -99,7 +99,7 @@ Partial Friend Class I_Contratto
         If ComboSedeAmm.SelectedValue Is Nothing Then Exit Sub
 
         C_SedeAmm = ComboSedeAmm.SelectedValue
-        ComboSedeAmm.Text = ComboSedeAmm.SelectedItem.ToString
+        ComboSedeAmm.Text = ComboSedeAmm.GetItemText(ComboSedeAmm.SelectedItem)
         If Not IsNt(C_SedeAmm) Then
             Data.Focus()
         End If

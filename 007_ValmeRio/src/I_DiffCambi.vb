@@ -127,7 +127,7 @@ Friend Class I_DiffCambi
                 ' The steps below mirror the Enter key handling: badge accounts keep only the
                 ' badge, and with no account yet chosen, the contact's type supplies one.
                 C_ContattoDebito = DataCombo2.SelectedValue
-                DataCombo2.Text = DataCombo2.SelectedItem.ToString
+                DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
                 If Not IsNt(C_ContattoDebito) Then
                     Id_Badge = C_ContattoDebito
                     N_BadgeDebito = F_Badge(Id_Badge)
@@ -217,7 +217,7 @@ Friend Class I_DiffCambi
 
             On Error Resume Next
             C_ContattoDebito = DataCombo2.SelectedValue
-            DataCombo2.Text = DataCombo2.SelectedItem.ToString
+            DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
             On Error Resume Next
             ' Cleared first so that a failed lookup leaves no badge rather than the previous
             ' contact's badge.
@@ -431,7 +431,7 @@ Friend Class I_DiffCambi
             Exit Sub
         Else
             C_progetto_Debito = DcProgetto.SelectedValue
-            DcProgetto.Text = DcProgetto.SelectedItem.ToString
+            DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
             Carica_ContiDebito()
             If Not IsNt(C_progetto_Debito) And C_progetto_Debito > 10000001 Then
                 C_SedeCompetenzaDebito = Sede_progetto(C_progetto_Debito)
@@ -655,7 +655,7 @@ AggContinua:
             Exit Sub
         Else
             C_ContoDebito = DCDebito.SelectedValue
-            DCDebito.Text = DCDebito.SelectedItem.ToString
+            DCDebito.Text = DCDebito.GetItemText(DCDebito.SelectedItem)
             Descrizione.Focus()
         End If
     End Sub
@@ -760,7 +760,7 @@ Prosegvo:
             Exit Sub
         Else
             C_SedeCompetenzaDebito = ComboSede.SelectedValue
-            ComboSede.Text = ComboSede.SelectedItem.ToString
+            ComboSede.Text = ComboSede.GetItemText(ComboSede.SelectedItem)
             If IsNt(C_SedeAmmDebito) And Not IsNt(C_SedeCompetenzaDebito) Then
                 C_SedeAmmDebito = C_SedeCompetenzaDebito
             End If
@@ -821,7 +821,7 @@ Prosegvo:
             Exit Sub
         Else
             C_SedeAmmDebito = ComboSedeAmm.SelectedValue
-            ComboSedeAmm.Text = ComboSedeAmm.SelectedItem.ToString
+            ComboSedeAmm.Text = ComboSedeAmm.GetItemText(ComboSedeAmm.SelectedItem)
             DCDebito.Focus()
         End If
     End Sub
@@ -1062,7 +1062,7 @@ LaAggiorna:
             Exit Sub
         Else
             C_Valuta = DC_Valuta.SelectedValue
-            DC_Valuta.Text = DC_Valuta.SelectedItem.ToString
+            DC_Valuta.Text = DC_Valuta.GetItemText(DC_Valuta.SelectedItem)
             If C_Valuta > 1001 Then
                 V_Valuta.Focus()
             Else
@@ -1548,7 +1548,7 @@ savoy:
             Exit Sub
         Else
             C_ContoAppoggio = DcCTransitorio.SelectedValue
-            DcCTransitorio.Text = DcCTransitorio.SelectedItem.ToString
+            DcCTransitorio.Text = DcCTransitorio.GetItemText(DcCTransitorio.SelectedItem)
             If Not IsNt(C_ContoAppoggio) Then
                 DC_Valuta.Enabled = True
                 DC_Valuta.Focus()

@@ -125,7 +125,7 @@ Friend Class I_DiffCambiCorr
         End If
         On Error Resume Next
         C_ContattoDebito = DataCombo2.SelectedValue
-        DataCombo2.Text = DataCombo2.SelectedItem.ToString
+        DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
         Descrizione.Focus()
 
 
@@ -302,7 +302,7 @@ Friend Class I_DiffCambiCorr
             Exit Sub
         End If
         C_progetto_Debito = DcProgetto.SelectedValue
-        DcProgetto.Text = DcProgetto.SelectedItem.ToString
+        DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
         Call Carica_ContiDebito()
 
 
@@ -468,7 +468,7 @@ Azzera:
             Exit Sub
         End If
         C_ContoDebito = DCDebito.SelectedValue
-        DCDebito.Text = DCDebito.SelectedItem.ToString
+        DCDebito.Text = DCDebito.GetItemText(DCDebito.SelectedItem)
 
         Descrizione.Focus()
     End Sub
@@ -563,7 +563,7 @@ Azzera:
             Exit Sub
         End If
         C_SedeCompetenzaDebito = ComboSede.SelectedValue
-        ComboSede.Text = ComboSede.SelectedItem.ToString
+        ComboSede.Text = ComboSede.GetItemText(ComboSede.SelectedItem)
         If IsNt(C_SedeAmmDebito) = True And IsNt(C_SedeCompetenzaDebito) = False Then
             C_SedeAmmDebito = C_SedeCompetenzaDebito
 
@@ -616,7 +616,7 @@ Azzera:
             Exit Sub
         End If
         C_SedeAmmDebito = ComboSedeAmm.SelectedValue
-        ComboSedeAmm.Text = ComboSedeAmm.SelectedItem.ToString
+        ComboSedeAmm.Text = ComboSedeAmm.GetItemText(ComboSedeAmm.SelectedItem)
         DCDebito.Focus()
 
     End Sub
@@ -783,7 +783,7 @@ Errore_Rilevato:
             Exit Sub
         End If
         C_Valuta = DC_Valuta.SelectedValue
-        DC_Valuta.Text = DC_Valuta.SelectedItem.ToString
+        DC_Valuta.Text = DC_Valuta.GetItemText(DC_Valuta.SelectedItem)
         ' Currencies above 1001 need a currency amount. 1001 goes straight to the euro amount,
         ' which is copied to the currency columns on save.
         If C_Valuta > 1001 Then
@@ -1377,7 +1377,7 @@ Errore_Rilevato2:
             Exit Sub
         End If
         C_ContoAppoggio = DcCTransitorio.SelectedValue
-        DcCTransitorio.Text = DcCTransitorio.SelectedItem.ToString
+        DcCTransitorio.Text = DcCTransitorio.GetItemText(DcCTransitorio.SelectedItem)
         If IsNt(C_ContoAppoggio) = False Then
             DC_Valuta.Focus()
         End If

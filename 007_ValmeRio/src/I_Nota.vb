@@ -237,7 +237,7 @@ Friend Class I_Nota
     Private Sub ComboSede_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboSede.SelectionChangeCommitted
         If ComboSede.SelectedValue Is Nothing Then Exit Sub
         C_SedeT = ComboSede.SelectedValue
-        ComboSede.Text = ComboSede.SelectedItem.ToString
+        ComboSede.Text = ComboSede.GetItemText(ComboSede.SelectedItem)
         DCBItem.Focus()
     End Sub
     Private Sub ComboSede_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ComboSede.Enter
@@ -261,7 +261,7 @@ Friend Class I_Nota
     Private Sub DcProgetto_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DcProgetto.SelectionChangeCommitted
         If DcProgetto.SelectedValue Is Nothing Then Exit Sub
         C_Progetto = DcProgetto.SelectedValue
-        DcProgetto.Text = DcProgetto.SelectedItem.ToString
+        DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
         ' Project ids above 10000001 take their branch from Sede_progetto and skip ComboSede. Any
         ' other nonzero id leaves the branch to the user.
         If Not IsNt(C_Progetto) And C_Progetto > 10000001 Then
@@ -323,7 +323,7 @@ Friend Class I_Nota
     Private Sub DCBItem_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DCBItem.SelectionChangeCommitted
         If DCBItem.SelectedValue Is Nothing Then Exit Sub
         c_conto1 = DCBItem.SelectedValue
-        DCBItem.Text = DCBItem.SelectedItem.ToString
+        DCBItem.Text = DCBItem.GetItemText(DCBItem.SelectedItem)
         If IsNt(c_conto1) Then Exit Sub
         PrezzoUnitario.Focus()
     End Sub
@@ -512,7 +512,7 @@ errHCont:
     Private Sub DataCombo3_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DataCombo3.SelectionChangeCommitted
         If DataCombo3.SelectedValue Is Nothing Then Exit Sub
         C_Pagamento = DataCombo3.SelectedValue
-        DataCombo3.Text = DataCombo3.SelectedItem.ToString
+        DataCombo3.Text = DataCombo3.GetItemText(DataCombo3.SelectedItem)
         Articolo.Focus()
     End Sub
     Private Sub DataCombo3_KeyPress(ByVal eventSender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DataCombo3.KeyPress
@@ -939,7 +939,7 @@ errH:
     Private Sub DataCombo2_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DataCombo2.SelectionChangeCommitted
         If DataCombo2.SelectedValue Is Nothing Then Exit Sub
         C_Contatto = DataCombo2.SelectedValue
-        DataCombo2.Text = DataCombo2.SelectedItem.ToString
+        DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
         If IsNt(C_Contatto) Then Exit Sub
 
         DataCombo3.Focus()

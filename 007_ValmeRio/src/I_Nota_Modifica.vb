@@ -168,7 +168,7 @@ Partial Class I_Nota_Modifica
 	Private Sub ComboSede_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboSede.SelectionChangeCommitted
 		If ComboSede.SelectedValue Is Nothing Then Exit Sub
 		C_SedeT = ComboSede.SelectedValue
-		ComboSede.Text = ComboSede.SelectedItem.ToString
+		ComboSede.Text = ComboSede.GetItemText(ComboSede.SelectedItem)
 		DCBItem.Focus()
 	End Sub
 
@@ -215,7 +215,7 @@ Partial Class I_Nota_Modifica
             Exit Sub
         End If
         C_Progetto = CDbl(DcProgetto.SelectedValue)
-        DcProgetto.Text = DcProgetto.SelectedItem.ToString()
+        DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
         ' For project ids above 10000001, the branch comes from Sede_progetto and focus skips to
         ' the account. For any other chosen project, the user picks the branch.
         CheckClng = Not IsNothing.IsNt(C_Progetto) And C_Progetto > 10000001
@@ -267,7 +267,7 @@ Partial Class I_Nota_Modifica
 	Private Sub DCBItem_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DCBItem.SelectionChangeCommitted
 		If DCBItem.SelectedValue Is Nothing Then Exit Sub
 		c_conto1 = DCBItem.SelectedValue
-		DCBItem.Text = DCBItem.SelectedItem.ToString
+		DCBItem.Text = DCBItem.GetItemText(DCBItem.SelectedItem)
 		' An account id of 0 keeps the focus on the account list instead of moving to the amount.
 		If c_conto1 = 0 Then
 			DCBItem.Focus()
@@ -388,7 +388,7 @@ UscitaModifiche:
     Private Sub DataCombo3_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataCombo3.SelectionChangeCommitted
         If DataCombo3.SelectedValue Is Nothing Then Exit Sub
         C_Pagamento = DataCombo3.SelectedValue
-        DataCombo3.Text = DataCombo3.SelectedItem.ToString
+        DataCombo3.Text = DataCombo3.GetItemText(DataCombo3.SelectedItem)
         Articolo.Focus()
     End Sub
 
@@ -807,7 +807,7 @@ uscitaerrore:
     Private Sub DataCombo2_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataCombo2.SelectionChangeCommitted
         If DataCombo2.SelectedValue Is Nothing Then Exit Sub
         C_Contatto = DataCombo2.SelectedValue
-        DataCombo2.Text = DataCombo2.SelectedItem.ToString()
+        DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
         If Not IsNothing.IsNt(C_Contatto) Then
             DataCombo3.Focus()
         End If

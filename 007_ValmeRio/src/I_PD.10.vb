@@ -184,7 +184,7 @@ Partial Friend Class I_PD
 
         On Error Resume Next
         PD_Contatto = DcContatti.SelectedValue
-        DcContatti.Text = DcContatti.SelectedItem.ToString
+        DcContatti.Text = DcContatti.GetItemText(DcContatti.SelectedItem)
 
         ' With no account yet, or an account for which F_UsaBadge is False, the account is taken
         ' from the contact. Accounts where F_UsaBadge is True keep theirs.
@@ -257,7 +257,7 @@ Partial Friend Class I_PD
         End If
         On Error GoTo Errore
         PD_Val = DcValute.SelectedValue
-        DcValute.Text = DcValute.SelectedItem.ToString
+        DcValute.Text = DcValute.GetItemText(DcValute.SelectedItem)
         ' The chosen currency is also written to this PC's TempLgg table. On any error the amount
         ' fields stay disabled and nothing is reported.
         cn.Execute("update TempLgg" & NomePc & " set idValuta = " & PD_Val)

@@ -108,7 +108,7 @@ L0:
         ' Ignored when nothing is selected, so PD_ProgR keeps its value.
         If DcProgettoIDP.SelectedValue Is Nothing Then Exit Sub
         PD_ProgR = DcProgettoIDP.SelectedValue
-        DcProgettoIDP.Text = DcProgettoIDP.SelectedItem.ToString
+        DcProgettoIDP.Text = DcProgettoIDP.GetItemText(DcProgettoIDP.SelectedItem)
         Frame4IDP.Enabled = True
         ' Projects above 10000001 take their site from Sede_progetto. For lower ids the site
         ' combobox is enabled so the user can pick it.
@@ -266,7 +266,7 @@ L0:
     Private Sub DCBItem2IDP_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles DCBItem2IDP.SelectionChangeCommitted
         If DCBItem2IDP.SelectedValue Is Nothing Then Exit Sub
         PD_ContoBanca = DCBItem2IDP.SelectedValue
-        DCBItem2IDP.Text = DCBItem2IDP.SelectedItem.ToString
+        DCBItem2IDP.Text = DCBItem2IDP.GetItemText(DCBItem2IDP.SelectedItem)
         DescriptionIDP.Focus()
     End Sub
     Private Sub DCBItem2IDP_Enter(eventSender As Object, eventArgs As EventArgs) Handles DCBItem2IDP.Enter
@@ -342,7 +342,7 @@ L0:
     Private Sub DCBItem1IDP_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles DcBitem1IDP.SelectionChangeCommitted
         If DcBitem1IDP.SelectedValue Is Nothing Then Exit Sub
         PD_ContoRicavo = DcBitem1IDP.SelectedValue
-        DcBitem1IDP.Text = DcBitem1IDP.SelectedItem.ToString
+        DcBitem1IDP.Text = DcBitem1IDP.GetItemText(DcBitem1IDP.SelectedItem)
         DCBItem2IDP.Focus()
     End Sub
 

@@ -34,7 +34,7 @@ Partial Friend Class I_PD
         ' A commit with no selected value is ignored, so the held site keeps its earlier value.
         If ComboSedeIDP.SelectedValue Is Nothing Then Exit Sub
         PD_SedeCom = CDbl(ComboSedeIDP.SelectedValue)
-        ComboSedeIDP.Text = ComboSedeIDP.SelectedItem.ToString
+        ComboSedeIDP.Text = ComboSedeIDP.GetItemText(ComboSedeIDP.SelectedItem)
         ' The administrative site falls back to Id_SedeGlobale when none is held yet.
         If IsNothing.IsNt((PD_SedeAmm)) Then PD_SedeAmm = Id_SedeGlobale
         If UsaSedeAmm() = True Then
@@ -91,7 +91,7 @@ Partial Friend Class I_PD
     Private Sub ComboSedeAmmIDP_SelectionChangeCommitted(ByVal sender As Object, ByVal e As EventArgs) Handles ComboSedeAmmIDP.SelectionChangeCommitted
         If ComboSedeAmmIDP.SelectedValue Is Nothing Then Exit Sub
         PD_SedeAmm = CDbl(ComboSedeAmmIDP.SelectedValue)
-        ComboSedeAmmIDP.Text = ComboSedeAmmIDP.SelectedItem.ToString
+        ComboSedeAmmIDP.Text = ComboSedeAmmIDP.GetItemText(ComboSedeAmmIDP.SelectedItem)
         ' Focus moves on to the contact only once an administrative site is held.
         If Not IsNothing.IsNt((PD_SedeAmm)) Then IDPDcContatto.Focus()
     End Sub
@@ -290,7 +290,7 @@ Partial Friend Class I_PD
     Private Sub IDPDcContatto_SelectionChangeCommitted(ByVal sender As Object, ByVal e As EventArgs) Handles IDPDcContatto.SelectionChangeCommitted
         If IDPDcContatto.SelectedValue Is Nothing Then Exit Sub
         PD_Contatto = CInt(IDPDcContatto.SelectedValue)
-        IDPDcContatto.Text = IDPDcContatto.SelectedItem.ToString
+        IDPDcContatto.Text = IDPDcContatto.GetItemText(IDPDcContatto.SelectedItem)
         DcBitem1IDP.Focus()
     End Sub
     Private Sub IDPDcContatto_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles IDPDcContatto.Enter
@@ -299,7 +299,7 @@ Partial Friend Class I_PD
     Private Sub IDPDcValute_SelectionChangeCommitted(ByVal sender As Object, ByVal e As EventArgs) Handles IDPDcValute.SelectionChangeCommitted
         If IDPDcValute.SelectedValue Is Nothing Then Exit Sub
         PD_Val = CDbl(IDPDcValute.SelectedValue)
-        IDPDcValute.Text = IDPDcValute.SelectedItem.ToString
+        IDPDcValute.Text = IDPDcValute.GetItemText(IDPDcValute.SelectedItem)
         ' When PD_ValCr is 1001 the gross field is skipped and focus goes straight to net.
         If PD_ValCr = 1001 Then
             NetTransferredIDP.Focus()

@@ -68,7 +68,7 @@ Partial Friend Class I_PD
 		' set to the new project.
 		PD_ProgR = AEDcProgettoL.SelectedValue
 		
-		AEDcProgettoL.Text = AEDcProgettoL.SelectedItem.ToString
+		AEDcProgettoL.Text = AEDcProgettoL.GetItemText(AEDcProgettoL.SelectedItem)
 		Cursor = System.Windows.Forms.Cursors.Default
 		
 		
@@ -252,7 +252,7 @@ Partial Friend Class I_PD
 		End If
 		
 		PD_Ccassa = AEDCBItem.SelectedValue
-		AEDCBItem.Text = AEDCBItem.SelectedItem.ToString
+		AEDCBItem.Text = AEDCBItem.GetItemText(AEDCBItem.SelectedItem)
 		AEDescription.Focus()
 		
 	End Sub
@@ -338,7 +338,7 @@ Partial Friend Class I_PD
 			Exit Sub
 		End If
 		PD_SedeCom = AEDCSede.SelectedValue
-		AEDCSede.Text = AEDCSede.SelectedItem.ToString
+		AEDCSede.Text = AEDCSede.GetItemText(AEDCSede.SelectedItem)
 		
 		If IsNt(PD_SedeAmm) Then
 			PD_SedeAmm = Id_SedeGlobale
@@ -402,7 +402,7 @@ Partial Friend Class I_PD
 			Exit Sub
 		End If
 		PD_SedeAmm = AEDCSedeAmm.SelectedValue
-		AEDCSedeAmm.Text = AEDCSedeAmm.SelectedItem.ToString
+		AEDCSedeAmm.Text = AEDCSedeAmm.GetItemText(AEDCSedeAmm.SelectedItem)
 		' Once an administrative office is stored, focus moves on to the contact.
 		If Not IsNt(PD_SedeAmm) Then
 			AEDcContatti.Focus()

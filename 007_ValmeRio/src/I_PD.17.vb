@@ -6,7 +6,7 @@ Partial Friend Class I_PD
     Private Sub AEDCContatti_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles AEDcContatti.SelectionChangeCommitted
         If AEDcContatti.SelectedValue Is Nothing Then Exit Sub
         PD_Contatto = CInt(AEDcContatti.SelectedValue)
-        AEDcContatti.Text = AEDcContatti.SelectedItem.ToString()
+        AEDcContatti.Text = AEDcContatti.GetItemText(AEDcContatti.SelectedItem)
         ' In a single-line If the colon-joined statements all depend on the condition, so the
         ' badge lookup and the focus move both happen only when a contact is set.
         If Not IsNt(PD_Contatto) Then N_Badge = F_Badge(PD_Contatto) : AEDCBItem.Focus()
@@ -119,7 +119,7 @@ Partial Friend Class I_PD
     Private Sub AEDataCombo3_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles AEDataCombo3.SelectionChangeCommitted
         If AEDataCombo3.SelectedValue Is Nothing Then Exit Sub
         PD_Val = AEDataCombo3.SelectedValue
-        AEDataCombo3.Text = AEDataCombo3.SelectedItem.ToString()
+        AEDataCombo3.Text = AEDataCombo3.GetItemText(AEDataCombo3.SelectedItem)
         AEGrossbirr.Focus()
     End Sub
 

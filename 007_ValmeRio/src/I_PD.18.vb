@@ -174,7 +174,7 @@ Partial Friend Class I_PD
         If SADCCreditore.SelectedValue Is Nothing Then Exit Sub
         PD_ContattoCp = SADCCreditore.SelectedValue
 
-        SADCCreditore.Text = SADCCreditore.SelectedItem.ToString
+        SADCCreditore.Text = SADCCreditore.GetItemText(SADCCreditore.SelectedItem)
         SAData.Focus()
     End Sub
     Private Sub SADCCreditore_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles SADCCreditore.Enter

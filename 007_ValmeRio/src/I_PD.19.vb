@@ -37,7 +37,7 @@ Partial Friend Class I_PD
             Exit Sub
         End If
         PD_SedeAmm = SAComboSedeAmm.SelectedValue
-        SAComboSedeAmm.Text = SAComboSedeAmm.SelectedItem.ToString
+        SAComboSedeAmm.Text = SAComboSedeAmm.GetItemText(SAComboSedeAmm.SelectedItem)
 
         If IsNothing.IsNt(PD_SedeAmm) = False Then
             SADCBItem.Focus()

@@ -116,7 +116,7 @@ Partial Friend Class I_PD
     Private Sub ScdDcContatto2_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles ScdDcContatto2.SelectionChangeCommitted
         If ScdDcContatto2.SelectedValue Is Nothing Then Exit Sub
         PD_Contatto = ScdDcContatto2.SelectedValue
-        ScdDcContatto2.Text = ScdDcContatto2.SelectedItem.ToString
+        ScdDcContatto2.Text = ScdDcContatto2.GetItemText(ScdDcContatto2.SelectedItem)
         ScdDcContatto2.text = CaricaValore("contatti", "nomesocietà", "idcontatto", PD_Contatto)
         ScdDescription.Enabled = True
         ScdDescription.Focus()
@@ -305,7 +305,7 @@ Partial Friend Class I_PD
         ' Exiting here keeps PD_Conto from being set to Nothing when no item is selected.
         If ScdDCBItem.SelectedValue Is Nothing Then Exit Sub
         PD_Conto = ScdDCBItem.SelectedValue
-        ScdDCBItem.Text = ScdDCBItem.SelectedItem.ToString
+        ScdDCBItem.Text = ScdDCBItem.GetItemText(ScdDCBItem.SelectedItem)
         If Not IsNt(PD_Conto) Then
             If F_UsaBadge(PD_Conto) = False And F_UsaContatto(PD_Conto) = False Then
                 Id_Badge = 0

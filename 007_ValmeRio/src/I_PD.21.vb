@@ -274,7 +274,7 @@ Partial Class I_PD
             Exit Sub
         End If
         PD_Val = ScdDcValute.SelectedValue
-        ScdDcValute.Text = ScdDcValute.SelectedItem.ToString
+        ScdDcValute.Text = ScdDcValute.GetItemText(ScdDcValute.SelectedItem)
         If Not IsNt(PD_Val) Then
             If IsNt(ScdAccount.Text) Then ScdAccount.Text = 0
             If IsNt(ScdAccountE.Text) Then ScdAccountE.Text = 0

@@ -260,7 +260,7 @@ Partial Friend Class I_PD
 			Exit Sub
 		Else
 			PD_ContattoCp = SIDcContatto.SelectedValue
-			SIDcContatto.Text = SIDcContatto.SelectedItem.ToString
+			SIDcContatto.Text = SIDcContatto.GetItemText(SIDcContatto.SelectedItem)
 			
 			SIData.Focus()
 			

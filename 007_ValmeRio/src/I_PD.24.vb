@@ -66,7 +66,7 @@ Partial Friend Class I_PD
 		If SIDCBItem.SelectedValue Is Nothing Then Exit Sub
 		On Error Resume Next
 		PD_ContoCp = SIDCBItem.SelectedValue
-		SIDCBItem.Text = SIDCBItem.SelectedItem.ToString
+		SIDCBItem.Text = SIDCBItem.GetItemText(SIDCBItem.SelectedItem)
 		If IsNt(PD_ContoCp) = False Then
 			' An account that uses neither a badge nor a contact cannot carry one. Any contact is
 			' cleared and focus skips straight to the date.
@@ -294,7 +294,7 @@ Partial Friend Class I_PD
 	Private Sub SIDcSede_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SIDcSede.SelectionChangeCommitted
 		If SIDcSede.SelectedValue Is Nothing Then Exit Sub
 		PD_SedeCom = SIDcSede.SelectedValue
-		SIDcSede.Text = SIDcSede.SelectedItem.ToString
+		SIDcSede.Text = SIDcSede.GetItemText(SIDcSede.SelectedItem)
 		' The administrative office is asked for only when UsaSedeAmm is set. Otherwise focus goes
 		' straight to the account.
 		If UsaSedeAmm = True Then
@@ -358,7 +358,7 @@ Partial Friend Class I_PD
 		If SIDcProgetto.SelectedValue Is Nothing Then Exit Sub
 		Me.Cursor = System.Windows.Forms.Cursors.Default
 		PD_ProgR = SIDcProgetto.SelectedValue
-		SIDcProgetto.Text = SIDcProgetto.SelectedItem.ToString
+		SIDcProgetto.Text = SIDcProgetto.GetItemText(SIDcProgetto.SelectedItem)
 		
 		Me.Cursor = System.Windows.Forms.Cursors.Default
 		' The currency list is reloaded for every project. Only a project other than 10000001 sets
@@ -393,7 +393,7 @@ Partial Friend Class I_PD
 		If SIDcSedeAmm.SelectedValue Is Nothing Then Exit Sub
 		
 		PD_SedeAmm = SIDcSedeAmm.SelectedValue
-		SIDcSedeAmm.Text = SIDcSedeAmm.SelectedItem.ToString
+		SIDcSedeAmm.Text = SIDcSedeAmm.GetItemText(SIDcSedeAmm.SelectedItem)
 		If IsNt(PD_SedeAmm) = False Then
 			
 			SIDCBItem.Focus()

@@ -229,7 +229,7 @@ Partial Friend Class I_PD
         If Not ICPDcContatto.SelectedValue Is Nothing Then
 
             PD_Contatto = ICPDcContatto.SelectedValue
-            ICPDcContatto.Text = ICPDcContatto.SelectedItem.ToString
+            ICPDcContatto.Text = ICPDcContatto.GetItemText(ICPDcContatto.SelectedItem)
             ICPDescription.Enabled = True
             ICPDescription.Focus()
 

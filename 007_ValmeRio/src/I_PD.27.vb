@@ -172,7 +172,7 @@ Partial Friend Class I_PD
 
         Else
             PD_Conto = ICPDCBItem.SelectedValue
-            ICPDCBItem.Text = ICPDCBItem.SelectedItem.ToString
+            ICPDCBItem.Text = ICPDCBItem.GetItemText(ICPDCBItem.SelectedItem)
             If Not IsNt(PD_Conto) Then
                 If Not F_UsaBadge(PD_Conto) And Not F_UsaContatto(PD_Conto) Then
                     Id_Badge = 0

@@ -34,7 +34,7 @@ Partial Friend Class I_PD
             Exit Sub
         End If
         PD_Val = ICPDValuta.SelectedValue
-        ICPDValuta.Text = ICPDValuta.SelectedItem.ToString
+        ICPDValuta.Text = ICPDValuta.GetItemText(ICPDValuta.SelectedItem)
         If Not IsNt(PD_Val) Then
             ' Amounts are seeded with 0 only when they fail IsNt, so amounts already typed are
             ' kept.
@@ -325,7 +325,7 @@ Partial Friend Class I_PD
         End If
         On Error Resume Next
         PD_ContattoD = GCDcContatto2.SelectedValue
-        GCDcContatto2.Text = GCDcContatto2.SelectedItem.ToString
+        GCDcContatto2.Text = GCDcContatto2.GetItemText(GCDcContatto2.SelectedItem)
         If Not IsNt(PD_ContattoD) Then
             Usac2 = F_UsaBadge(PD_ContoD)
             If Usac2 = True Then

@@ -89,7 +89,7 @@ Partial Friend Class I_PD
 	Private Sub GCDcCredito_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles GCDcCredito.SelectionChangeCommitted
 		If Not (GCDcCredito.SelectedValue Is Nothing) Then
 			PD_ContoCp = GCDcCredito.SelectedValue
-			GCDcCredito.Text = GCDcCredito.SelectedItem.ToString
+			GCDcCredito.Text = GCDcCredito.GetItemText(GCDcCredito.SelectedItem)
 			GCDcCTransitorio.Focus()
 		End If
 	End Sub
@@ -266,7 +266,7 @@ Partial Friend Class I_PD
 	Private Sub GCDcProgetto_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles GCDcProgetto.SelectionChangeCommitted
 		If Not (GCDcProgetto.SelectedValue Is Nothing) Then
 			PD_ProgR = GCDcProgetto.SelectedValue
-			GCDcProgetto.Text = GCDcProgetto.SelectedItem.ToString
+			GCDcProgetto.Text = GCDcProgetto.GetItemText(GCDcProgetto.SelectedItem)
 			GCCarica_ContiDebito()
 			Me.Cursor = System.Windows.Forms.Cursors.Default
 			' UsaSedeAmm decides whether the administrative site is asked at all. Focus in
@@ -438,7 +438,7 @@ Partial Friend Class I_PD
 	Private Sub GCDcDebito_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles GCDCDebito.SelectionChangeCommitted
 		If Not (GCDCDebito.SelectedValue Is Nothing) Then
 			PD_ContoD = GCDCDebito.SelectedValue
-			GCDCDebito.Text = GCDCDebito.SelectedItem.ToString
+			GCDCDebito.Text = GCDCDebito.GetItemText(GCDCDebito.SelectedItem)
 			GCDescrizione.Focus()
 		End If
 	End Sub

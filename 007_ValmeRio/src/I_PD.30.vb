@@ -37,7 +37,7 @@ Partial Friend Class I_PD
     Private Sub GCDcSede_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles GCDcSede.SelectionChangeCommitted
         If Not GCDcSede.SelectedValue Is Nothing Then
             I_PD_Variabili.PD_SedeCom = GCDcSede.SelectedValue
-            GCDcSede.Text = GCDcSede.SelectedItem.ToString
+            GCDcSede.Text = GCDcSede.GetItemText(GCDcSede.SelectedItem)
             If IsNothing.IsNt(I_PD_Variabili.PD_SedeAmm) Then I_PD_Variabili.PD_SedeAmm = Identificasede.Id_SedeGlobale
             GCDcSedeAmm.Text = CaricaValoriControlli.CaricaValore("elencosedi", "città", "idsede", I_PD_Variabili.PD_SedeAmm)
             If Not IsNothing.IsNt(I_PD_Variabili.PD_SedeCom) Then
@@ -81,7 +81,7 @@ Partial Friend Class I_PD
     Private Sub GCDcSedeAmm_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles GCDcSedeAmm.SelectionChangeCommitted
         If Not GCDcSedeAmm.SelectedValue Is Nothing Then
             I_PD_Variabili.PD_SedeAmm = GCDcSedeAmm.SelectedValue
-            GCDcSedeAmm.Text = GCDcSedeAmm.SelectedItem.ToString
+            GCDcSedeAmm.Text = GCDcSedeAmm.GetItemText(GCDcSedeAmm.SelectedItem)
             GCDCDebito.Focus()
         End If
     End Sub
@@ -113,7 +113,7 @@ Partial Friend Class I_PD
     Private Sub GCDcSedeAmm1_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles GCDcSedeAmm1.SelectionChangeCommitted
         If Not GCDcSedeAmm1.SelectedValue Is Nothing Then
             I_PD_Variabili.PD_SedeAmmDiv = GCDcSedeAmm1.SelectedValue
-            GCDcSedeAmm1.Text = GCDcSedeAmm1.SelectedItem.ToString
+            GCDcSedeAmm1.Text = GCDcSedeAmm1.GetItemText(GCDcSedeAmm1.SelectedItem)
             GCDcCredito.Focus()
         End If
     End Sub
@@ -258,7 +258,7 @@ L0:
     Private Sub GCDC_Valuta_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles GCDC_Valuta.SelectionChangeCommitted
         If Not GCDC_Valuta.SelectedValue Is Nothing Then
             PD_Val = GCDC_Valuta.SelectedValue
-            GCDC_Valuta.Text = GCDC_Valuta.SelectedItem.ToString
+            GCDC_Valuta.Text = GCDC_Valuta.GetItemText(GCDC_Valuta.SelectedItem)
             GCV_Valuta.Focus()
         End If
     End Sub

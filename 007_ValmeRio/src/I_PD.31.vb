@@ -96,7 +96,7 @@ Partial Friend Class I_PD
         ' Nothing is stored when no list item was committed.
         If GCDcCTransitorio.SelectedValue Is Nothing Then Exit Sub
         PD_ContoAppoggio = GCDcCTransitorio.SelectedValue
-        GCDcCTransitorio.Text = GCDcCTransitorio.SelectedItem.ToString
+        GCDcCTransitorio.Text = GCDcCTransitorio.GetItemText(GCDcCTransitorio.SelectedItem)
 
         ' The command button is enabled only once a bridging account is stored.
         If IsNt(PD_ContoAppoggio) = False Then
@@ -152,7 +152,7 @@ Partial Friend Class I_PD
     Private Sub GCDcSede1_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles GCDcSede1.SelectionChangeCommitted
         If GCDcSede1.SelectedValue Is Nothing Then Exit Sub
         PD_SedeComDiv = GCDcSede1.SelectedValue
-        GCDcSede1.Text = GCDcSede1.SelectedItem.ToString
+        GCDcSede1.Text = GCDcSede1.GetItemText(GCDcSede1.SelectedItem)
 
         ' An empty administrative office defaults to the global one.
         If IsNt(PD_SedeAmmDiv) Then
@@ -205,7 +205,7 @@ Partial Friend Class I_PD
     Private Sub GCDcProgetto1_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles GCDcProgetto1.SelectionChangeCommitted
         If GCDcProgetto1.SelectedValue Is Nothing Then Exit Sub
         PD_ProgRDiv = GCDcProgetto1.SelectedValue
-        GCDcProgetto1.Text = GCDcProgetto1.SelectedItem.ToString
+        GCDcProgetto1.Text = GCDcProgetto1.GetItemText(GCDcProgetto1.SelectedItem)
         ' Divisional projects skip the office field. The credit list is reloaded because its
         ' filter depends on PD_ProgRDiv.
         If PD_ProgRDiv > 10000001 Then
@@ -355,7 +355,7 @@ Partial Friend Class I_PD
         If GCDcContatto4.SelectedValue Is Nothing Then Exit Sub
         On Error Resume Next
         PD_ContattoC = GCDcContatto4.SelectedValue
-        GCDcContatto4.Text = GCDcContatto4.SelectedItem.ToString
+        GCDcContatto4.Text = GCDcContatto4.GetItemText(GCDcContatto4.SelectedItem)
 
         ' When the current account uses badges it is kept. Only the contact's badge is read, and
         ' the contact-type lookup is skipped.

@@ -236,7 +236,7 @@ Partial Friend Class I_PD
 		End If
 		
 		' memorizzo testo
-		INC_DcProgetto.Text = INC_DcProgetto.SelectedItem.ToString
+		INC_DcProgetto.Text = INC_DcProgetto.GetItemText(INC_DcProgetto.SelectedItem)
 		Dim annoint As Date
 		Dim annoi As Date
 		' INC_DcProgetto_Enter sends focus back to the date unless it parses, so the text is
@@ -412,7 +412,7 @@ Partial Friend Class I_PD
 		End If
 		
 		' memorizzo testo
-		INC_DCBItem_0.Text = INC_DCBItem_0.SelectedItem.ToString
+		INC_DCBItem_0.Text = INC_DCBItem_0.GetItemText(INC_DCBItem_0.SelectedItem)
 		INC_DCBItem_1.Focus()
 	End Sub
 	

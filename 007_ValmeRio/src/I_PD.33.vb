@@ -105,7 +105,7 @@ Partial Friend Class I_PD
         End If
 
         PD_ContoCp = CDbl(BPDCBItem.SelectedValue)
-        BPDCBItem.Text = BPDCBItem.SelectedItem.ToString
+        BPDCBItem.Text = BPDCBItem.GetItemText(BPDCBItem.SelectedItem)
         BPDCBItem.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
         BPEurodepositi.Enabled = True
         BPEurodepositi.ReadOnly = False
@@ -227,7 +227,7 @@ Partial Friend Class I_PD
 		' PD_SedeCom is set before BPPrepara_inserimento runs, and an empty administrative office
 		' then defaults to Id_SedeGlobale.
 		PD_SedeCom = CDbl(BPComboSede.SelectedValue)
-		BPComboSede.Text = BPComboSede.SelectedItem.ToString
+		BPComboSede.Text = BPComboSede.GetItemText(BPComboSede.SelectedItem)
 		
 		Call BPPrepara_inserimento()
 		
@@ -271,7 +271,7 @@ Partial Friend Class I_PD
 		End If
 		
 		PD_SedeAmm = CDbl(BPComboSedeAmm.SelectedValue)
-		BPComboSedeAmm.Text = BPComboSedeAmm.SelectedItem.ToString
+		BPComboSedeAmm.Text = BPComboSedeAmm.GetItemText(BPComboSedeAmm.SelectedItem)
 		
 		If Not IsNt(PD_SedeAmm) Then
 			BPNrPr.Focus()

@@ -17,7 +17,7 @@ Partial Friend Class I_PD
         End If
         ' A null selection was already rejected above, so PD_Contatto always holds a real id here.
         PD_Contatto = BPDcContatto.SelectedValue
-        BPDcContatto.Text = BPDcContatto.SelectedItem.ToString
+        BPDcContatto.Text = BPDcContatto.GetItemText(BPDcContatto.SelectedItem)
 
         If Not IsNt(PD_Contatto) Then
             PD_IPDC_Irpef0 = FF_Irpef(PD_Contatto)

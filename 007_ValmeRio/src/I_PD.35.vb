@@ -307,7 +307,7 @@ Partial Friend Class I_PD
 		' entry.
 		PD_IPDC_Irpef0 = BPDCIrpef0.SelectedValue
 		
-		BPDCIrpef0.Text = BPDCIrpef0.SelectedItem.ToString
+		BPDCIrpef0.Text = BPDCIrpef0.GetItemText(BPDCIrpef0.SelectedItem)
 		
 		BPSalvataggioIrpefTemp(0)
 		
@@ -374,7 +374,7 @@ Partial Friend Class I_PD
 
         PD_IPDC_Irpef1 = BPDCIrpef1.SelectedValue
 
-        BPDCIrpef1.Text = BPDCIrpef1.SelectedItem.ToString
+        BPDCIrpef1.Text = BPDCIrpef1.GetItemText(BPDCIrpef1.SelectedItem)
 
         BPSalvataggioIrpefTemp(1)
 
@@ -429,7 +429,7 @@ Partial Friend Class I_PD
 
         PD_IPDC_Irpef2 = BPDCIrpef2.SelectedValue
 
-        BPDCIrpef2.Text = BPDCIrpef2.SelectedItem.ToString
+        BPDCIrpef2.Text = BPDCIrpef2.GetItemText(BPDCIrpef2.SelectedItem)
 
         BPSalvataggioIrpefTemp(2)
 
@@ -484,7 +484,7 @@ Partial Friend Class I_PD
 
         PD_IPDC_Irpef3 = BPDCIrpef3.SelectedValue
 
-        BPDCIrpef3.Text = BPDCIrpef3.SelectedItem.ToString
+        BPDCIrpef3.Text = BPDCIrpef3.GetItemText(BPDCIrpef3.SelectedItem)
 
         BPSalvataggioIrpefTemp(3)
 
@@ -539,7 +539,7 @@ Partial Friend Class I_PD
 
         PD_IPDC_Irpef4 = BPDCIrpef4.SelectedValue
 
-        BPDCIrpef4.Text = BPDCIrpef4.SelectedItem.ToString
+        BPDCIrpef4.Text = BPDCIrpef4.GetItemText(BPDCIrpef4.SelectedItem)
 
         BPSalvataggioIrpefTemp(4)
 
@@ -594,7 +594,7 @@ Partial Friend Class I_PD
 
         PD_IPDC_Irpef5 = BPDCIrpef5.SelectedValue
 
-        BPDCIrpef5.Text = BPDCIrpef5.SelectedItem.ToString
+        BPDCIrpef5.Text = BPDCIrpef5.GetItemText(BPDCIrpef5.SelectedItem)
 
         BPSalvataggioIrpefTemp(5)
 

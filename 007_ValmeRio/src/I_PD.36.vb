@@ -62,7 +62,7 @@ Partial Friend Class I_PD
 		If BPDCIrpef6.SelectedValue Is Nothing Then Exit Sub
 		PD_IPDC_Irpef6 = BPDCIrpef6.SelectedValue
 		
-		BPDCIrpef6.Text = BPDCIrpef6.SelectedItem.ToString
+		BPDCIrpef6.Text = BPDCIrpef6.GetItemText(BPDCIrpef6.SelectedItem)
         BPSalvataggioIrpefTemp(6)
         BPImpIrpef6.Focus()
     End Sub
@@ -121,7 +121,7 @@ Partial Friend Class I_PD
 		If BPDCIrpef7.SelectedValue Is Nothing Then Exit Sub
 		PD_IPDC_Irpef7 = BPDCIrpef7.SelectedValue
 		
-		BPDCIrpef7.Text = BPDCIrpef7.SelectedItem.ToString
+		BPDCIrpef7.Text = BPDCIrpef7.GetItemText(BPDCIrpef7.SelectedItem)
         BPSalvataggioIrpefTemp(7)
         BPImpIrpef7.Focus()
     End Sub
@@ -272,7 +272,7 @@ Partial Friend Class I_PD
 		
 		PD_ProgR = BPDcProgetto.SelectedValue
 		
-		BPDcProgetto.Text = BPDcProgetto.SelectedItem.ToString
+		BPDcProgetto.Text = BPDcProgetto.GetItemText(BPDcProgetto.SelectedItem)
 		
         ' From here on, a failing call such as CDate on a non-date, a lookup, or the recordset
         ' open does not stop the handler, and the remaining steps still run.

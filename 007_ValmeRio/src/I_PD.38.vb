@@ -399,7 +399,7 @@ errore:
     Private Sub RADcRitenuta_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles RADcRitenuta.SelectionChangeCommitted
         If RADcRitenuta.SelectedValue Is Nothing Then Exit Sub
         PD_ArrIrpef = RADcRitenuta.SelectedValue
-        RADcRitenuta.Text = RADcRitenuta.SelectedItem.ToString
+        RADcRitenuta.Text = RADcRitenuta.GetItemText(RADcRitenuta.SelectedItem)
         RASalvaIrpefTemp()
         RADcBanca.Focus()
     End Sub
@@ -426,7 +426,7 @@ errore:
     Private Sub RaDcBanca_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles RADcBanca.SelectionChangeCommitted
         If RADcBanca.SelectedValue Is Nothing Then Exit Sub
         PD_ContoBanca = RADcBanca.SelectedValue
-        RADcBanca.Text = RADcBanca.SelectedItem.ToString
+        RADcBanca.Text = RADcBanca.GetItemText(RADcBanca.SelectedItem)
         ' While no bank account is set, focus stays on the bank picker. Once one is set, focus
         ' moves to the payment date.
         If IsNothing.IsNt(PD_ContoBanca) Then

@@ -36,7 +36,7 @@ Partial Friend Class I_PD
         ' &H80000005 is the system window color, undoing the red set when the project check fails.
         RADcBItem.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
         PD_ContoSpese = RADcBItem.SelectedValue
-        RADcBItem.Text = RADcBItem.SelectedItem.ToString()
+        RADcBItem.Text = RADcBItem.GetItemText(RADcBItem.SelectedItem)
         RAImporto.Enabled = True
         RAImporto.Focus()
     End Sub
@@ -131,7 +131,7 @@ Partial Friend Class I_PD
             Exit Sub
         End If
         PD_SedeCom = RADcSede.SelectedValue
-        RADcSede.Text = RADcSede.SelectedItem.ToString()
+        RADcSede.Text = RADcSede.GetItemText(RADcSede.SelectedItem)
         RAPrepara_inserimento()
         If Not IsNt(PD_SedeCom) Then
             If IsNt(PD_SedeAmm) Then PD_SedeAmm = Id_SedeGlobale
@@ -169,7 +169,7 @@ Partial Friend Class I_PD
             Exit Sub
         End If
         PD_SedeAmm = RADcSedeAmm.SelectedValue
-        RADcSedeAmm.Text = RADcSedeAmm.SelectedItem.ToString()
+        RADcSedeAmm.Text = RADcSedeAmm.GetItemText(RADcSedeAmm.SelectedItem)
         If Not IsNt(PD_SedeAmm) Then
             RANrPr.Focus()
         End If
@@ -362,7 +362,7 @@ Partial Friend Class I_PD
         End If
         Dim rsCD1 As New Recordset
         PD_Contatto = RADcContatti.SelectedValue
-        RADcContatti.Text = RADcContatti.SelectedItem.ToString()
+        RADcContatti.Text = RADcContatti.GetItemText(RADcContatti.SelectedItem)
         If Not IsNt(PD_Contatto) Then
             PD_Val = 1001
             RADcValute.Text = "Euro"

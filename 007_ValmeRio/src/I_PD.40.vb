@@ -346,7 +346,7 @@ Partial Friend Class I_PD
         If RADcProgetto.SelectedValue Is Nothing Then Exit Sub
 
         PD_ProgR = RADcProgetto.SelectedValue
-        RADcProgetto.Text = RADcProgetto.SelectedItem.ToString
+        RADcProgetto.Text = RADcProgetto.GetItemText(RADcProgetto.SelectedItem)
 
         ' From here on, errors are skipped. An empty or invalid date makes CDate fail, and the
         ' variable keeps its default of 1 January year 1, which then goes into ControllaDate.

@@ -250,7 +250,7 @@ ErrDiProgr:
         If RALDCBItem.SelectedValue Is Nothing Then Exit Sub
         RALDCBItem.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
         PD_ContoSpese = CInt(RALDCBItem.SelectedValue)
-        RALDCBItem.Text = RALDCBItem.SelectedItem.ToString
+        RALDCBItem.Text = RALDCBItem.GetItemText(RALDCBItem.SelectedItem)
         RALDcProgetto.Text = CaricaValore("progetti", "titolobreve", "id", PD_ProgR)
 
         RALDCBItem1.Enabled = True
@@ -282,7 +282,7 @@ ErrDiProgr:
     Private Sub RALDcProgetto_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles RALDcProgetto.SelectionChangeCommitted
         If RALDcProgetto.SelectedValue Is Nothing Then Exit Sub
         PD_ProgR = CDbl(RALDcProgetto.SelectedValue)
-        RALDcProgetto.Text = RALDcProgetto.SelectedItem.ToString
+        RALDcProgetto.Text = RALDcProgetto.GetItemText(RALDcProgetto.SelectedItem)
         ' The first check compares RALData with itself and the second compares it with the report
         ' date. Focus goes to whichever field fails. PD_ProgR keeps the new value in both cases.
         If Not ControllaDate(CDate(RALData.Text), CDate(RALData.Text), PD_ProgR, Id_SedeGlobale) Then
@@ -419,7 +419,7 @@ ErrDiProgr:
         'p.e. se sono 3 correnti sarebbe meglio inserire dei gruppi invece che
         'ID singoli
         PD_ContoBanca = CDbl(RALDCBItem1.SelectedValue)
-        RALDCBItem1.Text = RALDCBItem1.SelectedItem.ToString
+        RALDCBItem1.Text = RALDCBItem1.GetItemText(RALDCBItem1.SelectedItem)
         RALDcProgetto.Text = CaricaValore("progetti", "titolobreve", "id", PD_ProgR)
         ' An empty bank value keeps focus here until a bank account is chosen.
         If IsNt(PD_ContoBanca) Then

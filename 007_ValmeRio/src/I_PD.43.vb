@@ -20,7 +20,7 @@ Partial Friend Class I_PD
         End If
 
         PD_SedeCom = RALDcSede.SelectedValue
-        RALDcSede.Text = RALDcSede.SelectedItem.ToString()
+        RALDcSede.Text = RALDcSede.GetItemText(RALDcSede.SelectedItem)
 
         If IsNothing.IsNt(PD_SedeAmm) = True Then
             PD_SedeAmm = Id_SedeGlobale
@@ -58,7 +58,7 @@ Partial Friend Class I_PD
         End If
 
         PD_SedeAmm = RALDcSedeAmm.SelectedValue
-        RALDcSedeAmm.Text = RALDcSedeAmm.SelectedItem.ToString()
+        RALDcSedeAmm.Text = RALDcSedeAmm.GetItemText(RALDcSedeAmm.SelectedItem)
 
         If IsNothing.IsNt(PD_SedeAmm) = False Then
             RALDcContatto.Focus()
@@ -314,7 +314,7 @@ Partial Friend Class I_PD
         End If
 
         PD_Contatto = RALDcContatto.SelectedValue
-        RALDcContatto.Text = RALDcContatto.SelectedItem.ToString()
+        RALDcContatto.Text = RALDcContatto.GetItemText(RALDcContatto.SelectedItem)
 
         If IsNothing.IsNt(PD_Contatto) = False Then
             PD_ArrIrpef = FF_Irpef(PD_Contatto)
@@ -451,7 +451,7 @@ Partial Friend Class I_PD
         End If
 
         PD_Val = RALDcValuta.SelectedValue
-        RALDcValuta.Text = RALDcValuta.SelectedItem.ToString()
+        RALDcValuta.Text = RALDcValuta.GetItemText(RALDcValuta.SelectedItem)
 
         RALPagamento.Focus()
         Exit Sub
@@ -478,7 +478,7 @@ Partial Friend Class I_PD
         End If
 
         PD_ArrIrpef = RALDCBItem2.SelectedValue
-        RALDCBItem2.Text = RALDCBItem2.SelectedItem.ToString()
+        RALDCBItem2.Text = RALDCBItem2.GetItemText(RALDCBItem2.SelectedItem)
 
         If IsNothing.IsNt(PD_ArrIrpef) = True Then
             RALDCBItem2.Focus()

@@ -127,7 +127,7 @@ Partial Friend Class I_PD
     Private Sub AVCDcProgetto_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ACVDcProgetto.SelectionChangeCommitted
         If ACVDcProgetto.SelectedValue Is Nothing Then Exit Sub
         PD_ProgR = ACVDcProgetto.SelectedValue()
-        ACVDcProgetto.Text = ACVDcProgetto.SelectedItem.ToString
+        ACVDcProgetto.Text = ACVDcProgetto.GetItemText(ACVDcProgetto.SelectedItem)
         ' Projects with an id above 10000001 take their operating site from the project, and the
         ' user goes straight to the administrative site or the amount. Other projects leave the
         ' site to the user.
@@ -233,7 +233,7 @@ Partial Friend Class I_PD
         ' PD_Conto holds the chosen account id. The Enter handler rebuilds the displayed name from
         ' it.
         PD_Conto = AVCDCBanca1.SelectedValue()
-        AVCDCBanca1.Text = AVCDCBanca1.SelectedItem.ToString
+        AVCDCBanca1.Text = AVCDCBanca1.GetItemText(AVCDCBanca1.SelectedItem)
         ACVBankcharges.Focus()
     End Sub
     Private Sub AVCDCBanca1_Enter(ByVal sender As Object, ByVal e As EventArgs) Handles AVCDCBanca1.Enter
@@ -325,7 +325,7 @@ Partial Friend Class I_PD
     Private Sub AVCComboSede_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ACVComboSede.SelectionChangeCommitted
         If ACVComboSede.SelectedValue Is Nothing Then Exit Sub
         PD_SedeCom = ACVComboSede.SelectedValue()
-        ACVComboSede.Text = ACVComboSede.SelectedItem.ToString
+        ACVComboSede.Text = ACVComboSede.GetItemText(ACVComboSede.SelectedItem)
         ' The displayed text is the city looked up by the selected id, not the list item text.
         ACVComboSede.Text = CaricaValore("elencosedi", "città", "idsede", PD_SedeCom)
         If IsNothing.IsNt(PD_SedeAmm) = True Then PD_SedeAmm = Id_SedeGlobale

@@ -10,7 +10,7 @@ Partial Friend Class I_PD
             Exit Sub
         End If
         PD_SedeAmm = ACVComboSedeAmm.SelectedValue
-        ACVComboSedeAmm.Text = ACVComboSedeAmm.SelectedItem.ToString
+        ACVComboSedeAmm.Text = ACVComboSedeAmm.GetItemText(ACVComboSedeAmm.SelectedItem)
         sql = StringaDcValute()
         CaricaCB(ACVDcValuta, sql, "descrizione", "id")
         ACVDcValuta.Text = CaricaValore("Valute", "Descrizione", "id", PD_Val)
@@ -55,7 +55,7 @@ Partial Friend Class I_PD
             Exit Sub
         End If
         PD_Val = ACVDcValuta.SelectedValue
-        ACVDcValuta.Text = ACVDcValuta.SelectedItem.ToString
+        ACVDcValuta.Text = ACVDcValuta.GetItemText(ACVDcValuta.SelectedItem)
         ACVGrossbirr.Focus()
     End Sub
     Private Sub ACVDcValuta_KeyPress(ByVal eventSender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ACVDcValuta.KeyPress
@@ -72,7 +72,7 @@ Partial Friend Class I_PD
             Exit Sub
         End If
         PD_Contatto = ACVDcContatto.SelectedValue
-        ACVDcContatto.Text = ACVDcContatto.SelectedItem.ToString
+        ACVDcContatto.Text = ACVDcContatto.GetItemText(ACVDcContatto.SelectedItem)
         ACVDcValuta.Enabled = True
         ACVDcValuta.Focus()
     End Sub
@@ -185,7 +185,7 @@ Partial Friend Class I_PD
             Exit Sub
         End If
         PD_ContoCp = ACVDcBanca2.SelectedValue
-        ACVDcBanca2.Text = ACVDcBanca2.SelectedItem.ToString
+        ACVDcBanca2.Text = ACVDcBanca2.GetItemText(ACVDcBanca2.SelectedItem)
         ' The save button is enabled only after a bank account has been picked or Enter/Tab
         ' pressed here.
         ACVCommand1.Enabled = True
@@ -259,7 +259,7 @@ Partial Friend Class I_PD
             Exit Sub
         End If
         PD_ContoSpese = ACVDcSpese.SelectedValue
-        ACVDcSpese.Text = ACVDcSpese.SelectedItem.ToString
+        ACVDcSpese.Text = ACVDcSpese.GetItemText(ACVDcSpese.SelectedItem)
         ' Choosing a charges account moves focus on to the currency box.
         If IsNt(PD_ContoSpese) = False Then
             ACVDcValuta.Enabled = True

@@ -214,7 +214,7 @@ Partial Friend Class I_PD
 		PD_ContoCp = Me.BPLDCBItem.SelectedValue()
 		
 		'UPGRADE_ISSUE: Control BPLDCBitem non supportato dalle proprietà dinamiche. Fare clic qui per altre informazioni: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="1DC38343-973B-45CF-9BD4-E1356C304CFE"'
-		BPLDCBItem.Text = BPLDCBItem.SelectedItem.ToString
+		BPLDCBItem.Text = BPLDCBItem.GetItemText(BPLDCBItem.SelectedItem)
 		
 		
 		' The text is reloaded from the database in the same "name report-code" form the lists
@@ -375,7 +375,7 @@ Partial Friend Class I_PD
 		PD_ContoBanca = Me.BPLDcBanca.SelectedValue()
 		
 		'UPGRADE_ISSUE: Control BPLDcBanca non supportato dalle proprietà dinamiche. Fare clic qui per altre informazioni: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="1DC38343-973B-45CF-9BD4-E1356C304CFE"'
-		BPLDcBanca.Text = BPLDcBanca.SelectedItem.ToString
+		BPLDcBanca.Text = BPLDcBanca.GetItemText(BPLDcBanca.SelectedItem)
 		
 		If IsNt(PD_ContoCp) = True Then Exit Sub
 		
@@ -459,7 +459,7 @@ Partial Friend Class I_PD
 		PD_ProgR = Me.BPLDCProgetto.SelectedValue()
 		
 		'UPGRADE_ISSUE: Control BPLDCProgetto non supportato dalle proprietà dinamiche. Fare clic qui per altre informazioni: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="1DC38343-973B-45CF-9BD4-E1356C304CFE"'
-		BPLDCProgetto.Text = BPLDCProgetto.SelectedItem.ToString
+		BPLDCProgetto.Text = BPLDCProgetto.GetItemText(BPLDCProgetto.SelectedItem)
 		
 		' Cleared on every project change.
 		BPLC_Personalizza = False
@@ -580,7 +580,7 @@ Partial Friend Class I_PD
 		PD_SedeCom = Me.BPLDCSede.SelectedValue()
 		
 		'UPGRADE_ISSUE: Control BPLDCSede non supportato dalle proprietà dinamiche. Fare clic qui per altre informazioni: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="1DC38343-973B-45CF-9BD4-E1356C304CFE"'
-		BPLDCSede.Text = BPLDCSede.SelectedItem.ToString
+		BPLDCSede.Text = BPLDCSede.GetItemText(BPLDCSede.SelectedItem)
 		
 		If IsNt(PD_SedeCom) = True Then Exit Sub
 		'Carica i valori della sede

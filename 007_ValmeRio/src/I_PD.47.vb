@@ -142,7 +142,7 @@ Partial Friend Class I_PD
         ' With nothing selected PD_SedeAmm keeps its previous value.
         If BPLDCSedeAmm.SelectedValue Is Nothing Then Exit Sub
         PD_SedeAmm = BPLDCSedeAmm.SelectedValue
-        BPLDCSedeAmm.Text = BPLDCSedeAmm.SelectedItem.ToString
+        BPLDCSedeAmm.Text = BPLDCSedeAmm.GetItemText(BPLDCSedeAmm.SelectedItem)
         If Not IsNothing.IsNt(PD_SedeAmm) Then
             BPLDCBItem.Enabled = True
             BPLDCBItem.Focus()
@@ -443,7 +443,7 @@ Partial Friend Class I_PD
     Private Sub BPLDcContatti_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles BPLDcContatti.SelectionChangeCommitted
         If BPLDcContatti.SelectedValue Is Nothing Then Exit Sub
         PD_Contatto = BPLDcContatti.SelectedValue
-        BPLDcContatti.Text = BPLDcContatti.SelectedItem.ToString
+        BPLDcContatti.Text = BPLDcContatti.GetItemText(BPLDcContatti.SelectedItem)
         If Not IsNothing.IsNt(PD_Contatto) Then
             ' The contact goes through temp and is copied back after F_Badge, and Id_Badge then
             ' follows it.

@@ -162,7 +162,7 @@ Partial Friend Class I_PD
         ' The next field opens only when SelectedValue gives a non-empty currency. Otherwise focus
         ' stays on the combo.
         PD_Val = BPLDcValuta.SelectedValue
-        BPLDcValuta.Text = BPLDcValuta.SelectedItem.ToString
+        BPLDcValuta.Text = BPLDcValuta.GetItemText(BPLDcValuta.SelectedItem)
         If Not IsNt(PD_Val) Then
             BPLEurodepositi.Enabled = True
             BPLEurodepositi.Focus()

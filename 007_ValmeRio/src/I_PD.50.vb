@@ -190,7 +190,7 @@ ErroreDB:
 
         PD_ProgR = CDbl(TRDcProgetto.SelectedValue)
 
-        TRDcProgetto.Text = TRDcProgetto.SelectedItem.ToString
+        TRDcProgetto.Text = TRDcProgetto.GetItemText(TRDcProgetto.SelectedItem)
         If IsNothing.IsNt(PD_ProgR) Then Exit Sub
         ' CDate raises if TRIddate is not a date; the Enter handler sends focus back to TRIddate
         ' in that case. The entry date is used as both bounds of the check.
@@ -370,7 +370,7 @@ ErroreDB:
     Private Sub TRDCBanca1_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TRDCBanca1.SelectionChangeCommitted
         If TRDCBanca1.SelectedValue Is Nothing Then Exit Sub
         PD_ContoBanca = CDbl(TRDCBanca1.SelectedValue)
-        TRDCBanca1.Text = TRDCBanca1.SelectedItem.ToString
+        TRDCBanca1.Text = TRDCBanca1.GetItemText(TRDCBanca1.SelectedItem)
 
 
         ' With no transfer charges the expense account is not needed, so focus skips straight to

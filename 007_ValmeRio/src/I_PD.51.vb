@@ -65,7 +65,7 @@ Partial Friend Class I_PD
             Exit Sub
         Else
             PD_ContoSpese = TRDcSpese.SelectedValue
-            TRDcSpese.Text = TRDcSpese.SelectedItem.ToString
+            TRDcSpese.Text = TRDcSpese.GetItemText(TRDcSpese.SelectedItem)
             If IsNt(PD_ContoSpese) = False Then
                 ' Focus goes to the contact when F_UsaBadge requires one; otherwise the command
                 ' button is enabled straight away.
@@ -114,7 +114,7 @@ Partial Friend Class I_PD
             Exit Sub
         Else
             PD_SedeCom = TRComboSede.SelectedValue
-            TRComboSede.Text = TRComboSede.SelectedItem.ToString
+            TRComboSede.Text = TRComboSede.GetItemText(TRComboSede.SelectedItem)
             If IsNt(PD_SedeAmm) = True Then
                 PD_SedeAmm = Id_SedeGlobale
                 TRDCSedeAmm.Text = CaricaValore("elencosedi", "città", "idsede", PD_SedeAmm)
@@ -175,7 +175,7 @@ Partial Friend Class I_PD
             Exit Sub
         Else
             PD_SedeAmm = TRDCSedeAmm.SelectedValue
-            TRDCSedeAmm.Text = TRDCSedeAmm.SelectedItem.ToString
+            TRDCSedeAmm.Text = TRDCSedeAmm.GetItemText(TRDCSedeAmm.SelectedItem)
             If IsNt(PD_SedeAmm) = False Then
                 TRDescrizione.Focus()
             End If
@@ -210,7 +210,7 @@ Partial Friend Class I_PD
             Exit Sub
         Else
             PD_Val = TRDCValute.SelectedValue
-            TRDCValute.Text = TRDCValute.SelectedItem.ToString
+            TRDCValute.Text = TRDCValute.GetItemText(TRDCValute.SelectedItem)
             ' Currency 1001 books against F_ContoInvii and goes straight to the gross amount; any
             ' other currency uses F_ContoTransfers and asks for the amount in currency first.
             If PD_Val = 1001 Then

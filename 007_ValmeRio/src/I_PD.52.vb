@@ -60,7 +60,7 @@ Partial Friend Class I_PD
 
         If TRDcContatto.SelectedValue Is Nothing Then Exit Sub
         PD_Contatto = TRDcContatto.SelectedValue
-        TRDcContatto.Text = TRDcContatto.SelectedItem.ToString
+        TRDcContatto.Text = TRDcContatto.GetItemText(TRDcContatto.SelectedItem)
 
         N_Badge = ""
         ' A badge is looked up only when the expense account uses badges. Otherwise it is cleared.

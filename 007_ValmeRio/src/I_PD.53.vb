@@ -46,7 +46,7 @@ Partial Friend Class I_PD
 			Exit Sub
 		End If
 		PD_ProgR = TRPDcProgetto.SelectedValue
-		TRPDcProgetto.Text = TRPDcProgetto.SelectedItem.ToString
+		TRPDcProgetto.Text = TRPDcProgetto.GetItemText(TRPDcProgetto.SelectedItem)
 		Me.Cursor = System.Windows.Forms.Cursors.Default
 		
 		If IsNt(PD_ProgR) Then
@@ -195,7 +195,7 @@ Partial Friend Class I_PD
 			Exit Sub
 		End If
 		PD_ContoBanca = TRPDCBanca1.SelectedValue
-		TRPDCBanca1.Text = TRPDCBanca1.SelectedItem.ToString
+		TRPDCBanca1.Text = TRPDCBanca1.GetItemText(TRPDCBanca1.SelectedItem)
 		' With no transfer charges, the charges account is skipped and focus goes to the partner.
 		If IsNt(TRPTransfercharges.Text) Then
 			DCCPartner.Enabled = True
@@ -322,7 +322,7 @@ Partial Friend Class I_PD
 		End If
 		
 		PD_SedeCom = TRPComboSede.SelectedValue
-		TRPComboSede.Text = TRPComboSede.SelectedItem.ToString
+		TRPComboSede.Text = TRPComboSede.GetItemText(TRPComboSede.SelectedItem)
 		' Without an administrative office, the global office is used.
 		If IsNt(PD_SedeAmm) Then
 			PD_SedeAmm = Id_SedeGlobale
@@ -379,7 +379,7 @@ Partial Friend Class I_PD
 			Exit Sub
 		End If
 		PD_SedeAmm = TRPDCSedeAmm.SelectedValue
-		TRPDCSedeAmm.Text = TRPDCSedeAmm.SelectedItem.ToString
+		TRPDCSedeAmm.Text = TRPDCSedeAmm.GetItemText(TRPDCSedeAmm.SelectedItem)
 		If Not IsNt(PD_SedeAmm) Then
 			TRPDescrizione.Focus()
 		End If
@@ -415,7 +415,7 @@ Partial Friend Class I_PD
 		End If
 		
 		PD_Val = TRPDCValute.SelectedValue
-		TRPDCValute.Text = TRPDCValute.SelectedItem.ToString
+		TRPDCValute.Text = TRPDCValute.GetItemText(TRPDCValute.SelectedItem)
 		' Currency 1001 posts to F_ContoInvii and goes straight to the gross amount. Any other
 		' currency posts to F_ContoTransfers and asks first for the amount in that currency.
 		If PD_Val = 1001 Then

@@ -95,7 +95,7 @@ Partial Friend Class I_PD
         If TRPDcSpese.SelectedValue Is Nothing Then Return
 
         PD_ContoSpese = TRPDcSpese.SelectedValue
-        TRPDcSpese.Text = TRPDcSpese.SelectedItem.ToString
+        TRPDcSpese.Text = TRPDcSpese.GetItemText(TRPDcSpese.SelectedItem)
 
         If IsNothing.IsNt(PD_ContoSpese) = False Then
             DCCPartner.Enabled = True
@@ -184,7 +184,7 @@ Partial Friend Class I_PD
 
         TRPC_ContoTransfers = DCCPartner.SelectedValue
 
-        DCCPartner.Text = DCCPartner.SelectedItem.ToString
+        DCCPartner.Text = DCCPartner.GetItemText(DCCPartner.SelectedItem)
         If ValutaIdeale.F_UsaContatto(TRPC_ContoTransfers) = False Then
             TRPCommand1.Enabled = True
             TRPCommand1.Focus()
@@ -286,7 +286,7 @@ Partial Friend Class I_PD
         If TRPDcContatto.SelectedValue Is Nothing Then Return
 
         PD_Contatto = TRPDcContatto.SelectedValue
-        TRPDcContatto.Text = TRPDcContatto.SelectedItem.ToString
+        TRPDcContatto.Text = TRPDcContatto.GetItemText(TRPDcContatto.SelectedItem)
         TRPC_ContoTransfers = F_IdContoContatti(PD_Contatto)
 
         DCCPartner.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", TRPC_ContoTransfers)

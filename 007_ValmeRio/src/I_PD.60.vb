@@ -198,7 +198,7 @@ Partial Friend Class I_PD
 		' PD_Conto keeps its value in that case.
 		If BP24DCBItem.SelectedValue Is Nothing Then Exit Sub
 		PD_Conto = BP24DCBItem.SelectedValue
-		BP24DCBItem.Text = BP24DCBItem.SelectedItem.ToString()
+		BP24DCBItem.Text = BP24DCBItem.GetItemText(BP24DCBItem.SelectedItem)
 		If IsNt(PD_Conto) = False Then 
 			' The row update only runs while BP24_Riga holds a transaction id. Otherwise the
 			' choice just becomes the current account.
@@ -345,7 +345,7 @@ Partial Friend Class I_PD
 	Private Sub BP24DcProgetto_SelectionChangemitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles BP24DcProgetto.SelectionChangeCommitted
 		If BP24DcProgetto.SelectedValue Is Nothing Then Exit Sub
 		PD_ProgR = BP24DcProgetto.SelectedValue
-		BP24DcProgetto.Text = BP24DcProgetto.SelectedItem.ToString()
+		BP24DcProgetto.Text = BP24DcProgetto.GetItemText(BP24DcProgetto.SelectedItem)
 		
         ' Project ids above 10000001 count as a specific project. The date check only warns and
         ' does not block the choice.

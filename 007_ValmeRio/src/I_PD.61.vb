@@ -9,7 +9,7 @@ Partial Friend Class I_PD
 	Private Sub BP24ComboSede_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles BP24ComboSede.SelectionChangeCommitted
         If BP24ComboSede.SelectedValue Is Nothing Then Exit Sub
 		PD_SedeCom = BP24ComboSede.SelectedValue
-        BP24ComboSede.Text = BP24ComboSede.SelectedItem.ToString
+        BP24ComboSede.Text = BP24ComboSede.GetItemText(BP24ComboSede.SelectedItem)
         If IsNt(PD_SedeAmm) Then
             PD_SedeAmm = Id_SedeGlobale
             BP24Field.Text = CaricaValore("elencosedi", "città", "idsede", PD_SedeAmm)
@@ -84,7 +84,7 @@ Partial Friend Class I_PD
 	Private Sub BP24Field_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles BP24Field.SelectionChangeCommitted
         If BP24Field.SelectedValue Is Nothing Then Exit Sub
 		PD_SedeAmm = BP24Field.SelectedValue
-        BP24Field.Text = BP24Field.SelectedItem.ToString
+        BP24Field.Text = BP24Field.GetItemText(BP24Field.SelectedItem)
 		
 		On Error Resume Next
 		cn.Execute("update TempLggBusta" & NomePc & " set idsedeamm = " & PD_SedeAmm)

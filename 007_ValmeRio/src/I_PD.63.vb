@@ -180,7 +180,7 @@ Partial Friend Class I_PD
         If BP24Dipendente.SelectedValue Is Nothing Then Exit Sub
         On Error Resume Next
         PD_Contatto = BP24Dipendente.SelectedValue
-        BP24Dipendente.Text = BP24Dipendente.SelectedItem.ToString
+        BP24Dipendente.Text = BP24Dipendente.GetItemText(BP24Dipendente.SelectedItem)
         BP24_tipoAnafragifa = F_IdTipoAnagrafica(PD_Contatto)
 
         'aggiorno il build pages
@@ -244,7 +244,7 @@ Partial Friend Class I_PD
         On Error GoTo Fine
 Fine:
         PD_Val = BP24DcValuta.SelectedValue
-        BP24DcValuta.Text = BP24DcValuta.SelectedItem.ToString
+        BP24DcValuta.Text = BP24DcValuta.GetItemText(BP24DcValuta.SelectedItem)
         cn.Execute("update TempLggBusta" & NomePc & " set idValuta = " & PD_Val)
         If Not IsNt(PD_Val) Then
             BP24Button1.Focus()
@@ -335,7 +335,7 @@ Fine:
         BP24_Creditore = 0
         If BP24CheckFC.CheckState = CheckState.Checked Then
             BP24_Creditore = BP24_DcCreditore.SelectedValue
-            BP24_DcCreditore.Text = BP24_DcCreditore.SelectedItem.ToString
+            BP24_DcCreditore.Text = BP24_DcCreditore.GetItemText(BP24_DcCreditore.SelectedItem)
             PD_Conto = F_IdContoContatti(BP24_Creditore)
             BP24DCBItem.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", PD_Conto)
 

@@ -120,7 +120,7 @@ Partial Friend Class I_PD
 		If DCBItem.SelectedValue Is Nothing Then Exit Sub
 		
 		PD_Conto = DCBItem.SelectedValue
-		DCBItem.Text = DCBItem.SelectedItem.ToString
+		DCBItem.Text = DCBItem.GetItemText(DCBItem.SelectedItem)
 		
 		' A null account leaves here before the currency box is enabled or parameters loaded.
 		If IsNt(PD_Conto) Then Exit Sub
@@ -229,7 +229,7 @@ ERR_Renamed:
 		If DcProgetto.SelectedValue Is Nothing Then Exit Sub
 		
 		PD_ProgR = DcProgetto.SelectedValue
-		DcProgetto.Text = DcProgetto.SelectedItem.ToString
+		DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
 		If Not IsNt(PD_ProgR) Then
 			Me.Cursor = System.Windows.Forms.Cursors.Default
 			
@@ -331,7 +331,7 @@ ERR_Renamed:
 		If ComboSede.SelectedValue Is Nothing Then Exit Sub
 		
 		PD_SedeCom = ComboSede.SelectedValue
-		ComboSede.Text = ComboSede.SelectedItem.ToString
+		ComboSede.Text = ComboSede.GetItemText(ComboSede.SelectedItem)
 		
 		If IsNt(PD_SedeAmm) Then
 			PD_SedeAmm = Id_SedeGlobale
@@ -387,7 +387,7 @@ ERR_Renamed:
 		If ComboSedeAmm.SelectedValue Is Nothing Then Exit Sub
 		
 		PD_SedeAmm = ComboSedeAmm.SelectedValue
-		ComboSedeAmm.Text = ComboSedeAmm.SelectedItem.ToString
+		ComboSedeAmm.Text = ComboSedeAmm.GetItemText(ComboSedeAmm.SelectedItem)
 		If Not IsNt(PD_SedeAmm) Then Data.Focus()
 		
 	End Sub

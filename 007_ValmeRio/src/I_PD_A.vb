@@ -13,7 +13,7 @@ Partial Friend Class I_PD
 			Exit Sub
 		End If
 		PD_Ccassa = INC_DCBItem_1.SelectedValue
-		INC_DCBItem_1.Text = INC_DCBItem_1.SelectedItem.ToString
+		INC_DCBItem_1.Text = INC_DCBItem_1.GetItemText(INC_DCBItem_1.SelectedItem)
 		' From here on errors are ignored, so a failing Focus cannot break the handler.
 		On Error Resume Next
 		Inc_DCValuta.Focus()
@@ -189,7 +189,7 @@ Partial Friend Class I_PD
 			Exit Sub
 		End If
 		PD_SedeCom = INC_DcSede.SelectedValue
-		INC_DcSede.Text = INC_DcSede.SelectedItem.ToString
+		INC_DcSede.Text = INC_DcSede.GetItemText(INC_DcSede.SelectedItem)
 		' An empty administrative site defaults to Id_SedeGlobale, and its city is shown.
 		If IsNt(PD_SedeAmm) Then
 			PD_SedeAmm = Id_SedeGlobale
@@ -254,7 +254,7 @@ Partial Friend Class I_PD
 			Exit Sub
 		End If
 		PD_SedeAmm = INC_DcSedeAmm.SelectedValue
-		INC_DcSedeAmm.Text = INC_DcSedeAmm.SelectedItem.ToString
+		INC_DcSedeAmm.Text = INC_DcSedeAmm.GetItemText(INC_DcSedeAmm.SelectedItem)
 		If IsNt(PD_SedeAmm) = False Then
 			INC_DCBItem_0.Focus()
 		End If
@@ -377,7 +377,7 @@ Partial Friend Class I_PD
 		End If
 		
 		PD_Val = Inc_DCValuta.SelectedValue
-		Inc_DCValuta.Text = Inc_DCValuta.SelectedItem.ToString
+		Inc_DCValuta.Text = Inc_DCValuta.GetItemText(Inc_DCValuta.SelectedItem)
 		
 		INC_GrossBirr.Focus()
 		

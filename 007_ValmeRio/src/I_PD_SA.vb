@@ -51,7 +51,7 @@ Partial Friend Class I_PD
         If SADCBItem.SelectedValue Is Nothing Then Exit Sub
         On Error Resume Next
 		PD_ContoCp = SADCBItem.SelectedValue
-		SADCBItem.Text = SADCBItem.SelectedItem.ToString
+		SADCBItem.Text = SADCBItem.GetItemText(SADCBItem.SelectedItem)
 		If Not IsNt(PD_ContoCp) Then
 			' An account that takes neither a badge nor a contact gets its creditor cleared, and
 			' focus skips straight to the date. Otherwise the user goes on to the creditor.
@@ -270,7 +270,7 @@ Partial Friend Class I_PD
 
         Me.Cursor = System.Windows.Forms.Cursors.Default
         PD_ProgR = SADcProgetto.SelectedValue
-        SADcProgetto.Text = SADcProgetto.SelectedItem.ToString()
+        SADcProgetto.Text = SADcProgetto.GetItemText(SADcProgetto.SelectedItem)
         Me.Cursor = System.Windows.Forms.Cursors.Default
         ' Both branches reload the currencies. Only a project other than 10000001 sets the
         ' operating office from its own office.
@@ -306,7 +306,7 @@ Partial Friend Class I_PD
         If SADcComp.SelectedValue Is Nothing Then Exit Sub
 
         PD_SedeCom = SADcComp.SelectedValue
-        SADcComp.Text = SADcComp.SelectedItem.ToString
+        SADcComp.Text = SADcComp.GetItemText(SADcComp.SelectedItem)
 
 		' Focus goes to the administrative office only when UsaSedeAmm is set. Otherwise it goes
 		' straight to the account.

@@ -203,7 +203,7 @@ Uscita:
 
         C_ProgettoRendiconto = DcProgetto.SelectedValue
 
-        DcProgetto.Text = DcProgetto.SelectedItem.ToString
+        DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
 
         Carica_Conti()
 
@@ -377,7 +377,7 @@ Uscita:
 
         C_contobanca = DCBItem_0.SelectedValue
 
-        DCBItem_0.Text = DCBItem_0.SelectedItem.ToString
+        DCBItem_0.Text = DCBItem_0.GetItemText(DCBItem_0.SelectedItem)
 
         DCBItem_1.Focus()
 
@@ -389,7 +389,7 @@ Uscita:
 
         C_ContoCassa = DCBItem_1.SelectedValue
 
-        DCBItem_1.Text = DCBItem_1.SelectedItem.ToString
+        DCBItem_1.Text = DCBItem_1.GetItemText(DCBItem_1.SelectedItem)
 
         DcValute.Focus()
 
@@ -441,7 +441,7 @@ Uscita:
 
         C_SedeC = ComboSede.SelectedValue
 
-        ComboSede.Text = ComboSede.SelectedItem.ToString
+        ComboSede.Text = ComboSede.GetItemText(ComboSede.SelectedItem)
 
         If IsNt(C_SedeAmm) And Not IsNt(C_SedeC) Then
             C_SedeAmm = C_SedeC
@@ -509,7 +509,7 @@ Uscita:
 
         C_SedeAmm = ComboSedeAmm.SelectedValue
 
-        ComboSedeAmm.Text = ComboSedeAmm.SelectedItem.ToString
+        ComboSedeAmm.Text = ComboSedeAmm.GetItemText(ComboSedeAmm.SelectedItem)
 
         If Not IsNt(C_SedeAmm) Then
             DCBItem_0.Focus()
@@ -633,7 +633,7 @@ Uscita:
 
         C_Valuta_2 = DcValute.SelectedValue
 
-        DcValute.Text = DcValute.SelectedItem.ToString
+        DcValute.Text = DcValute.GetItemText(DcValute.SelectedItem)
 
         grossbirr.Focus()
     End Sub

@@ -239,7 +239,7 @@ Partial Friend Class I_partita_doppiaAmantiXls
 		If DataCombo1.SelectedValue Is Nothing Then Exit Sub
 
         C_fornitoreCp = DataCombo1.SelectedValue
-        DataCombo1.Text = DataCombo1.SelectedItem.ToString
+        DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem)
 
         ' The badge test uses the counterpart account from the previous lookup. When it applies,
         ' only the badge is read and the account lookup below is skipped.
@@ -316,7 +316,7 @@ Partial Friend Class I_partita_doppiaAmantiXls
 		If DataCombo2.SelectedValue Is Nothing Then Exit Sub
 		
         C_fornitore = DataCombo2.SelectedValue
-        DataCombo2.Text = DataCombo2.SelectedItem.ToString
+        DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
         ' C_Conto is forced to 0 before the badge test so the test never receives an empty
         ' account.
         If IsNt(C_Conto) Then

@@ -128,7 +128,7 @@ Partial Friend Class I_partita_doppiaAmantiXls
         If DataCombo3.SelectedValue Is Nothing Then : Exit Sub : End If
 
         C_valutaF = DataCombo3.SelectedValue
-        DataCombo3.Text = DataCombo3.SelectedItem.ToString()
+        DataCombo3.Text = DataCombo3.GetItemText(DataCombo3.SelectedItem)
         ' The bank balance in this currency is recalculated only for a set currency. Otherwise
         ' focus stays on the combo.
         If Not IsNt(C_valutaF) Then
@@ -183,7 +183,7 @@ Partial Friend Class I_partita_doppiaAmantiXls
 
         ' C_valuta is an Integer, so the selected value is converted to an Integer here.
         C_valuta = DataCombo4.SelectedValue
-        DataCombo4.Text = DataCombo4.SelectedItem.ToString()
+        DataCombo4.Text = DataCombo4.GetItemText(DataCombo4.SelectedItem)
         ' Balances are refreshed and Account is enabled only once a currency is set.
         If Not IsNt(C_valuta) Then
             Saldo_Cassa1.Text = Saldo_Cassa()

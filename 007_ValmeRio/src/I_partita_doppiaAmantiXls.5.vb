@@ -302,7 +302,7 @@ Partial Friend Class I_partita_doppiaAmantiXls
         If DataCombo5.SelectedValue Is Nothing Then Exit Sub
 
         C_ContoF = DataCombo5.SelectedValue
-        DataCombo5.Text = DataCombo5.SelectedItem.ToString
+        DataCombo5.Text = DataCombo5.GetItemText(DataCombo5.SelectedItem)
         LeggiTabella()
 
         DataCombo6.Focus()
@@ -347,7 +347,7 @@ Partial Friend Class I_partita_doppiaAmantiXls
         If DataCombo6.SelectedValue Is Nothing Then Exit Sub
 
         C_ContattoF = DataCombo6.SelectedValue
-        DataCombo6.Text = DataCombo6.SelectedItem.ToString
+        DataCombo6.Text = DataCombo6.GetItemText(DataCombo6.SelectedItem)
         LeggiTabella()
 
 

@@ -369,7 +369,7 @@ Private Sub DCBItem_SelectionChangeCommitted(ByVal sender As System.Object, ByVa
 	If DCBItem.SelectedValue Is Nothing Then Exit Sub
 	C_Conto = DCBItem.SelectedValue
 
-	DCBItem.Text = DCBItem.SelectedItem.ToString
+	DCBItem.Text = DCBItem.GetItemText(DCBItem.SelectedItem)
 
 	If IsNothing.IsNt(C_Conto) = True Then
 		DCBItem.Focus()

@@ -15,7 +15,7 @@ Partial Friend Class I_partita_doppiaAmantiXls
         ' With Option Strict Off the selected value converts implicitly to Double; a non-numeric
         ' value throws here, as this handler has no error trap.
         C_contoCp = DcBitemCp.SelectedValue
-        DcBitemCp.Text = DcBitemCp.SelectedItem.ToString
+        DcBitemCp.Text = DcBitemCp.GetItemText(DcBitemCp.SelectedItem)
         ' If IsNt holds for the account, focus stays on the account combo and no balances or
         ' linked group are computed.
         If IsNt(C_contoCp) Then
@@ -112,7 +112,7 @@ Partial Friend Class I_partita_doppiaAmantiXls
 
 
         C_ProgettoF = DcProgettoF.SelectedValue
-        DcProgettoF.Text = DcProgettoF.SelectedItem.ToString
+        DcProgettoF.Text = DcProgettoF.GetItemText(DcProgettoF.SelectedItem)
 
         LeggiTabella()
         CaricaFiltri()
@@ -159,7 +159,7 @@ Partial Friend Class I_partita_doppiaAmantiXls
 
 
         C_Progetto = DcProgetto.SelectedValue
-        DcProgetto.Text = DcProgetto.SelectedItem.ToString
+        DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
 
         ' The account list depends on the project, so it is reloaded before moving to the site.
         CaricaDcBItem()
@@ -257,7 +257,7 @@ Partial Friend Class I_partita_doppiaAmantiXls
         If ComboSede.SelectedValue Is Nothing Then Exit Sub
 
         C_Sede = ComboSede.SelectedValue
-        ComboSede.Text = ComboSede.SelectedItem.ToString
+        ComboSede.Text = ComboSede.GetItemText(ComboSede.SelectedItem)
         If Not IsNt(C_Sede) Then
             If UsaSedeAmm() Then
                 ComboSedeAmm.Focus()
@@ -285,7 +285,7 @@ Partial Friend Class I_partita_doppiaAmantiXls
 
         ' Only the filter site changes here; C_SedeAmm, used by the entry, is untouched.
         C_SedeAmmF = DcSedeF.SelectedValue
-        DcSedeF.Text = DcSedeF.SelectedItem.ToString
+        DcSedeF.Text = DcSedeF.GetItemText(DcSedeF.SelectedItem)
 
         LeggiTabella()
 
@@ -312,7 +312,7 @@ Partial Friend Class I_partita_doppiaAmantiXls
         If ComboSedeAmm.SelectedValue Is Nothing Then Exit Sub
 
         C_SedeAmm = ComboSedeAmm.SelectedValue
-        ComboSedeAmm.Text = ComboSedeAmm.SelectedItem.ToString
+        ComboSedeAmm.Text = ComboSedeAmm.GetItemText(ComboSedeAmm.SelectedItem)
         If Not IsNt(C_SedeAmm) Then
             Data.Focus()
         End If

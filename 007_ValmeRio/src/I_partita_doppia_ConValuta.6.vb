@@ -233,7 +233,7 @@ Partial Friend Class I_partita_doppia_ConValuta
         End If
         ' Relies on Option Strict Off to convert the selected value to Double.
         C_Conto = DCBItem.SelectedValue
-        DCBItem.Text = DCBItem.SelectedItem.ToString
+        DCBItem.Text = DCBItem.GetItemText(DCBItem.SelectedItem)
         If IsNt(C_Conto) Then Exit Sub
 
         ' The currency box is enabled before CaricaParametri runs.
@@ -317,7 +317,7 @@ ERR_NGP_Cmd:
         End If
 
         C_Progetto = DcProgetto.SelectedValue
-        DcProgetto.Text = DcProgetto.SelectedItem.ToString
+        DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
         ' The reporting project always mirrors the selected one.
         C_ProgettoRendiconto = C_Progetto
         ' Only project ids above 10000001 fill in offices and currency; any other id just moves
@@ -388,7 +388,7 @@ ERR_NGP_Cmd:
             Exit Sub
         End If
         C_SedeCompetenza = ComboSede.SelectedValue
-        ComboSede.Text = ComboSede.SelectedItem.ToString
+        ComboSede.Text = ComboSede.GetItemText(ComboSede.SelectedItem)
 
         ' Only an unset administrative office is filled with Id_SedeGlobale; one already chosen is
         ' kept.

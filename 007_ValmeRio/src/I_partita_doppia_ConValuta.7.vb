@@ -37,7 +37,7 @@ Partial Friend Class I_partita_doppia_ConValuta
         ' previous value.
         If ComboSedeAmm.SelectedValue Is Nothing Then Exit Sub
         C_SedeAmm = CDbl(ComboSedeAmm.SelectedValue)
-        ComboSedeAmm.Text = ComboSedeAmm.SelectedItem.ToString
+        ComboSedeAmm.Text = ComboSedeAmm.GetItemText(ComboSedeAmm.SelectedItem)
         ' A failed update of the per-workstation temp table is ignored, and focus still moves on.
         On Error Resume Next
         cn.Execute("update TempLgg" & NomePc & " set idsedeamm = " & C_SedeAmm)

@@ -78,7 +78,7 @@ Public Class ImportAics
         ' The project id is set only here, and the Budget button stays disabled until a project is
         ' picked.
         C_Progetto = DCProgetto.SelectedValue
-        DCProgetto.Text = DCProgetto.SelectedItem.ToString()
+        DCProgetto.Text = DCProgetto.GetItemText(DCProgetto.SelectedItem)
         DCProgetto.Text = CaricaValoriControlli.CaricaValore("Progetti", "titolobreve", "id", C_Progetto)
         Command2.Enabled = True
         Command2.Focus()

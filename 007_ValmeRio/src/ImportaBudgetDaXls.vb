@@ -93,7 +93,7 @@ finewhere10:
         On Error Resume Next
         If (DCProgetto.SelectedValue) Is Nothing Then Exit Sub
         Id_Progetto = DCProgetto.SelectedValue
-        DCProgetto.Text = DCProgetto.SelectedItem.ToString
+        DCProgetto.Text = DCProgetto.GetItemText(DCProgetto.SelectedItem)
 
         DCProgetto.Text = CaricaValore("Progetti", "titolobreve", "id", Id_Progetto)
         Command1.Enabled = True

@@ -103,7 +103,7 @@ errl:
             Exit Sub
         End If
         C_SedeAmm = CDbl(ComboSedeAmm.SelectedValue)
-        ComboSedeAmm.Text = ComboSedeAmm.SelectedItem.ToString
+        ComboSedeAmm.Text = ComboSedeAmm.GetItemText(ComboSedeAmm.SelectedItem)
         Valuta.Focus()
     End Sub
     ''' <summary>
@@ -132,7 +132,7 @@ errl:
             Exit Sub
         End If
         C_cash = CInt(DCBItem1.SelectedValue)
-        DCBItem1.Text = DCBItem1.SelectedItem.ToString
+        DCBItem1.Text = DCBItem1.GetItemText(DCBItem1.SelectedItem)
         If IsNt(C_Progetto) = False Then
             Call AggiornaValori()
         End If
@@ -143,7 +143,7 @@ errl:
             Exit Sub
         End If
         C_bank = CInt(DcBitem2.SelectedValue)
-        DcBitem2.Text = DcBitem2.SelectedItem.ToString
+        DcBitem2.Text = DcBitem2.GetItemText(DcBitem2.SelectedItem)
         If IsNt(C_Progetto) = False Then
             Call AggiornaValori()
         End If
@@ -158,7 +158,7 @@ errl:
             Exit Sub
         End If
         C_pcontribution = CDbl(DcBItem3.SelectedValue)
-        DcBItem3.Text = DcBItem3.SelectedItem.ToString
+        DcBItem3.Text = DcBItem3.GetItemText(DcBItem3.SelectedItem)
         If IsNt(C_Progetto) = False Then
             Call AggiornaValori()
         End If
@@ -183,7 +183,7 @@ errl:
             Exit Sub
         End If
         C_Progetto = CDbl(DcProgetto.SelectedValue)
-        DcProgetto.Text = DcProgetto.SelectedItem.ToString
+        DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
         If IsNt(C_Progetto) = False Then
             Call AggiornaValori()
         End If
@@ -349,7 +349,7 @@ ANCORA:
         ' choice is replaced by the project's own office.
         If Me.C_Progetto = 10000001 Then
             VariabiliComuni.C_SedeCompetenza = CDbl(ComboSede.SelectedValue)
-            ComboSede.Text = ComboSede.SelectedItem.ToString
+            ComboSede.Text = ComboSede.GetItemText(ComboSede.SelectedItem)
             ComboSede.Text = CaricaValore("elencosedi", "città", "idsede", C_SedeCompetenza)
             If IsNt(C_SedeAmm) = True And IsNt(VariabiliComuni.C_SedeCompetenza) = False Then
                 C_SedeAmm = VariabiliComuni.C_SedeCompetenza
@@ -624,7 +624,7 @@ ERR:
             Exit Sub
         End If
         C_Contatto = CDbl(DataCombo2.SelectedValue)
-        DataCombo2.Text = DataCombo2.SelectedItem.ToString
+        DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
 
         Command2.Enabled = True
         Command2.Visible = True

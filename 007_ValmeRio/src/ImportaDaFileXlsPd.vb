@@ -416,7 +416,7 @@ prossimo:
 
 		C_Sede = DCSede.SelectedValue
 
-		DCSede.Text = DCSede.SelectedItem.ToString
+		DCSede.Text = DCSede.GetItemText(DCSede.SelectedItem)
 
 		AggiornaValori()
 

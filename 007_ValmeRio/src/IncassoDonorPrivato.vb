@@ -250,7 +250,7 @@ ERR_Renamed:
 
 		C_ProgettoRendiconto = DcProgetto.SelectedValue
 
-		DcProgetto.Text = DcProgetto.SelectedItem.ToString
+		DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
 
 		Frame4.Enabled = True
 
@@ -438,7 +438,7 @@ M_WHERE:
 	Private Sub DCBItem2_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DCBItem2.SelectionChangeCommitted
 		If DCBItem2.SelectedValue Is Nothing Then Exit Sub
 		C_contobanca = DCBItem2.SelectedValue
-		DCBItem2.Text = DCBItem2.SelectedItem.ToString
+		DCBItem2.Text = DCBItem2.GetItemText(DCBItem2.SelectedItem)
 
 		C_idgruppo2 = Conto_Collegato(C_contobanca)
 		Description.Focus()
@@ -463,7 +463,7 @@ M_WHERE:
 
 		End If
 		C_contoRicavo = DcBitem1.SelectedValue
-		DcBitem1.Text = DcBitem1.SelectedItem.ToString
+		DcBitem1.Text = DcBitem1.GetItemText(DcBitem1.SelectedItem)
 
 		DCBItem2.Focus()
 	End Sub
@@ -493,7 +493,7 @@ M_WHERE:
 		If ComboSede.SelectedValue Is Nothing Then Exit Sub
 
 		C_SedeC = ComboSede.SelectedValue
-		ComboSede.Text = ComboSede.SelectedItem.ToString
+		ComboSede.Text = ComboSede.GetItemText(ComboSede.SelectedItem)
 
 		' The admin branch follows the competence branch only while the admin branch is unset.
 		If IsNt(C_SedeAmm) = True And IsNt(C_SedeC) = False Then C_SedeAmm = C_SedeC
@@ -549,7 +549,7 @@ M_WHERE:
 		If ComboSedeAmm.SelectedValue Is Nothing Then Exit Sub
 
 		C_SedeAmm = ComboSedeAmm.SelectedValue
-		ComboSedeAmm.Text = ComboSedeAmm.SelectedItem.ToString
+		ComboSedeAmm.Text = ComboSedeAmm.GetItemText(ComboSedeAmm.SelectedItem)
 
 		If IsNt(C_SedeAmm) = False Then
 			DataCombo2.Focus()
@@ -695,7 +695,7 @@ M_WHERE:
 		If DataCombo2.SelectedValue Is Nothing Then Exit Sub
 
 		C_Contatto = DataCombo2.SelectedValue
-		DataCombo2.Text = DataCombo2.SelectedItem.ToString
+		DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
 
 		DcBitem1.Focus()
 	End Sub
@@ -706,7 +706,7 @@ M_WHERE:
 		If DataCombo3.SelectedValue Is Nothing Then Exit Sub
 
 		C_Valuta_2 = DataCombo3.SelectedValue
-		DataCombo3.Text = DataCombo3.SelectedItem.ToString
+		DataCombo3.Text = DataCombo3.GetItemText(DataCombo3.SelectedItem)
 
 		' Currency 1001 skips the gross field and goes straight to the net amount.
 		If C_Valuta_2 = 1001 Then

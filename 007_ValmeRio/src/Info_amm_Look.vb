@@ -106,7 +106,7 @@ Public Class Info_amm_Look
         End If
         ' The bound value must convert to a number.
         C_Progetto = CDbl(DCProgetto.SelectedValue)
-        DCProgetto.Text = DCProgetto.SelectedItem.ToString
+        DCProgetto.Text = DCProgetto.GetItemText(DCProgetto.SelectedItem)
         DCSede.Focus()
     End Sub
     Private Sub DCSede_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles DCSede.Enter
@@ -130,7 +130,7 @@ Public Class Info_amm_Look
             Exit Sub
         End If
         C_Sede = CDbl(DCSede.SelectedValue)
-        DCSede.Text = DCSede.SelectedItem.ToString
+        DCSede.Text = DCSede.GetItemText(DCSede.SelectedItem)
         Command2.Focus()
     End Sub
     Private Sub Command2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Command2.Click

@@ -59,7 +59,7 @@ Friend Class InsContiForfait
         If Conto.SelectedValue Is Nothing Then Exit Sub
         C_Conto = Conto.SelectedValue
 
-        Conto.Text = Conto.SelectedItem.ToString
+        Conto.Text = Conto.GetItemText(Conto.SelectedItem)
 
 
         quotaForfait.Focus()
@@ -247,7 +247,7 @@ Friend Class InsContiForfait
 
         If Progetto.SelectedValue Is Nothing Then Exit Sub
         C_Progetto = Progetto.SelectedValue
-        Progetto.Text = Progetto.SelectedItem.ToString
+        Progetto.Text = Progetto.GetItemText(Progetto.SelectedItem)
         If Not IsNothing.IsNt(C_Progetto) Then
 
             ' Only the accounts of the chosen project, shown as nomeconto, a space, contoreport.

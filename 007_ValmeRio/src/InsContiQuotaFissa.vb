@@ -52,7 +52,7 @@ Friend Class InsContiQuotaFissa
         If Conto.SelectedValue Is Nothing Then Exit Sub
 
         C_Conto = Conto.SelectedValue
-        Conto.Text = Conto.SelectedItem.ToString()
+        Conto.Text = Conto.GetItemText(Conto.SelectedItem)
         If IsNt(C_Conto) Then Exit Sub
 
         Errore = False
@@ -257,7 +257,7 @@ Errore: MsgBox(Err.Description)
         If Progetto.SelectedValue Is Nothing Then Exit Sub
 
         C_Progetto = Progetto.SelectedValue
-        Progetto.Text = Progetto.SelectedItem.ToString()
+        Progetto.Text = Progetto.GetItemText(Progetto.SelectedItem)
 
         If Not IsNt(C_Progetto) Then
 

@@ -124,7 +124,7 @@ Friend Class LocalStaffBasicTable
         ' Choosing an account saves at once, using whatever is in Descrizione.
         C_ContoCosto = CDbl(DcCombo.SelectedValue)
 
-        DcCombo.Text = DcCombo.SelectedItem.ToString
+        DcCombo.Text = DcCombo.GetItemText(DcCombo.SelectedItem)
 
         Salvataggio()
         If Errore Then

@@ -142,7 +142,7 @@ L0:
 
 
         C_SedeC = CDbl(ComboSede.SelectedValue)
-        ComboSede.Text = ComboSede.SelectedItem.ToString
+        ComboSede.Text = ComboSede.GetItemText(ComboSede.SelectedItem)
 
 
         If IsNt(C_SedeAmm) = True And IsNt(C_SedeC) = False Then C_SedeAmm = C_SedeC
@@ -224,7 +224,7 @@ L0:
         End If
 
         C_Conto = CDbl(DCBItem.SelectedValue)
-        DCBItem.Text = DCBItem.SelectedItem.ToString
+        DCBItem.Text = DCBItem.GetItemText(DCBItem.SelectedItem)
         If IsNt(C_Conto) Then
             DCBItem.Focus()
         Else
@@ -289,7 +289,7 @@ L0:
         End If
 
         Id_Progetto = CDbl(DcProgetto.SelectedValue)
-        DcProgetto.Text = DcProgetto.SelectedItem.ToString
+        DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
         If IsNt(Id_Progetto) = False And Id_Progetto > 10000001 Then
             C_SedeC = Sede_progetto(Id_Progetto)
             ' Cleared on each new project above 10000001, so that an administrative office from an
@@ -315,7 +315,7 @@ L0:
             Exit Sub
         End If
         C_SedeAmm = CDbl(ComboSedeAmm.SelectedValue)
-        ComboSedeAmm.Text = ComboSedeAmm.SelectedItem.ToString
+        ComboSedeAmm.Text = ComboSedeAmm.GetItemText(ComboSedeAmm.SelectedItem)
         If IsNt(C_SedeAmm) = False Then
             DCBItem.Focus()
         End If

@@ -329,7 +329,7 @@ Partial Friend Class M_ConciliaBadge
         If DataCombo2.SelectedValue Is Nothing Then
         Else
             C_Contatto = CDbl(DataCombo2.SelectedValue)
-            DataCombo2.Text = DataCombo2.SelectedItem.ToString
+            DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
             On Error Resume Next
             C_Contatto = 0
 

@@ -220,7 +220,7 @@ Partial Class M_ConciliaBadgeDebiti
             Exit Sub
         End If
         Id_Progetto = DataProgetto.SelectedValue
-        DataProgetto.Text = DataProgetto.SelectedItem.ToString
+        DataProgetto.Text = DataProgetto.GetItemText(DataProgetto.SelectedItem)
         C_SedeCompetenza = Sede_progetto(Id_Progetto)
         DataProgetto.Text = CaricaValore("progetti", "titolobreve", "id", Id_Progetto)
         DataSede.Text = CaricaValore("elencosedi", "città", "idsede", C_SedeCompetenza)

@@ -189,7 +189,7 @@ Partial Friend Class Correzione_contabilità
     Private Sub DataCombo1_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataCombo1.SelectionChangeCommitted
         If DataCombo1.SelectedValue Is Nothing = True Then Exit Sub
         C_Sede = DataCombo1.SelectedValue
-        DataCombo1.Text = DataCombo1.SelectedItem.ToString
+        DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem)
 
         If IsNt(C_Sede) Then Exit Sub
         Me.Cursor = System.Windows.Forms.Cursors.AppStarting

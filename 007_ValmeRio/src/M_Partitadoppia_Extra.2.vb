@@ -95,7 +95,7 @@ Partial Friend Class M_Partitadoppia_Extra
             Exit Sub
         End If
         C_Contatto = DataCombo2.SelectedValue
-        DataCombo2.Text = DataCombo2.SelectedItem.ToString
+        DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
         If Not IsNt(C_Contatto) Then
 
             ' The contact's account and its linked group are derived before the item list is
@@ -192,7 +192,7 @@ Partial Friend Class M_Partitadoppia_Extra
         End If
 
         C_Valuta = DCValute.SelectedValue
-        DCValute.Text = DCValute.SelectedItem.ToString
+        DCValute.Text = DCValute.GetItemText(DCValute.SelectedItem)
         If Not IsNt(C_Valuta) Then
             Correggi_Valuta()
             Importodepositi.Enabled = True

@@ -288,7 +288,7 @@ Partial Friend Class M_Partitadoppia_Extra
         If DcBItem.SelectedValue Is Nothing Then
         Else
             C_Conto = CDbl(DcBItem.SelectedValue)
-            DcBItem.Text = DcBItem.SelectedItem.ToString()
+            DcBItem.Text = DcBItem.GetItemText(DcBItem.SelectedItem)
             If IsNothing.IsNt(C_Conto) Then
                 DcBItem.Focus()
             Else

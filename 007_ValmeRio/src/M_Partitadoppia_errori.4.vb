@@ -257,7 +257,7 @@ Partial Friend Class M_Partitadoppia_errori
             Exit Sub
         Else
             C_SedeComp = ComboSede.SelectedValue
-            ComboSede.Text = ComboSede.SelectedItem.ToString
+            ComboSede.Text = ComboSede.GetItemText(ComboSede.SelectedItem)
             ' Comparison binds tighter than And, so this reads IsNt(C_SedeAmm) And
             ' (IsNt(C_SedeComp) = False). Only in that case is the administrative office copied
             ' from the office.
@@ -487,7 +487,7 @@ Partial Friend Class M_Partitadoppia_errori
             Exit Sub
         Else
             C_Valuta = DCValute.SelectedValue
-            DCValute.Text = DCValute.SelectedItem.ToString
+            DCValute.Text = DCValute.GetItemText(DCValute.SelectedItem)
             If IsNt(C_Valuta) = False Then
                 ' The deposit amount field is enabled only once a currency is set.
                 Importodepositi.Enabled = True

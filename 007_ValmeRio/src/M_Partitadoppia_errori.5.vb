@@ -12,7 +12,7 @@ Partial Friend Class M_Partitadoppia_errori
 		' The old value is kept so Visualizza_errore runs only when the project really changes.
 		C_progettorendiconto_old = C_ProgettoRendiconto
 		C_ProgettoRendiconto = DcProgetto.SelectedValue
-		DcProgetto.Text = DcProgetto.SelectedItem.ToString
+		DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
 		CaricaDcBItem()
 		If C_ProgettoRendiconto <> C_progettorendiconto_old Then
 			Visualizza_errore()
@@ -55,7 +55,7 @@ Partial Friend Class M_Partitadoppia_errori
 		
 		If ComboSedeAmm.SelectedValue Is Nothing Then Exit Sub
 		C_SedeAmm = ComboSedeAmm.SelectedValue
-		ComboSedeAmm.Text = ComboSedeAmm.SelectedItem.ToString
+		ComboSedeAmm.Text = ComboSedeAmm.GetItemText(ComboSedeAmm.SelectedItem)
 		If Not IsNt(C_SedeAmm) Then
 			Data.Focus()
 		End If

@@ -6,7 +6,7 @@ Partial Friend Class M_Partitadoppia_errori
     Private Sub DCBitem_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DcBItem.SelectionChangeCommitted
         If DcBItem.SelectedValue Is Nothing Then Exit Sub
         C_Conto = DcBItem.SelectedValue
-        DcBItem.Text = DcBItem.SelectedItem.ToString  ' visualizza codice corretto
+        DcBItem.Text = DcBItem.GetItemText(DcBItem.SelectedItem)  ' visualizza codice corretto
         If IsNothing.IsNt(C_Conto) Then Exit Sub
         DCValute.Enabled = True
         C_IdGruppo = Funzioni_base.Conto_Collegato(C_Conto)
@@ -190,7 +190,7 @@ Err_DCBItem_SelectionChangeCommitted:
         If DataCombo2.SelectedValue Is Nothing Then Exit Sub
         On Error Resume Next
         C_Contatto = DataCombo2.SelectedValue
-        DataCombo2.Text = DataCombo2.SelectedItem.ToString
+        DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
         Description.Focus()
     End Sub
 

@@ -169,7 +169,7 @@ Partial Friend Class MovimentiBadge_filtra
         ' Changing the account reloads every list that depends on C_Conto. The project stays as it
         ' was and still narrows the currencies.
         C_Conto = DataContoBadge.SelectedValue
-        DataContoBadge.Text = DataContoBadge.SelectedItem.ToString
+        DataContoBadge.Text = DataContoBadge.GetItemText(DataContoBadge.SelectedItem)
         If IsNt(C_Conto) = False Then
             DataContoBadge.Text = CaricaValoriControlli.CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_Conto)
         End If

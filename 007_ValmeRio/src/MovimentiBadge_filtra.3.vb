@@ -224,7 +224,7 @@ Partial Friend Class MovimentiBadge_filtra
             Exit Sub
         End If
         C_Progetto = DataCombo1.SelectedValue
-        DataCombo1.Text = DataCombo1.SelectedItem.ToString
+        DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem)
 
         DCValute.Focus()
     End Sub
@@ -242,7 +242,7 @@ Partial Friend Class MovimentiBadge_filtra
             Exit Sub
         End If
         C_Sede = DataCombo2.SelectedValue
-        DataCombo2.Text = DataCombo2.SelectedItem.ToString
+        DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
         DataCombo4.Focus()
     End Sub
 
@@ -278,7 +278,7 @@ Partial Friend Class MovimentiBadge_filtra
             Exit Sub
         End If
         C_SedeAmm = DataCombo4.SelectedValue
-        DataCombo4.Text = DataCombo4.SelectedItem.ToString
+        DataCombo4.Text = DataCombo4.GetItemText(DataCombo4.SelectedItem)
         Ridimensiona()
 
     End Sub
@@ -313,7 +313,7 @@ Partial Friend Class MovimentiBadge_filtra
         ' and the previous value is kept.
         On Error Resume Next
         C_Contatto = DataCombo3.SelectedValue
-        DataCombo3.Text = DataCombo3.SelectedItem.ToString
+        DataCombo3.Text = DataCombo3.GetItemText(DataCombo3.SelectedItem)
         ' Calcola_totaliCB filters on P_Badge, not on C_Contatto, so the contact choice reaches
         ' those totals only through the badge.
         P_Badge = F_Badge(C_Contatto)

@@ -8,7 +8,7 @@ Partial Friend Class MovimentiBadge_filtra
         If DCValute.SelectedValue Is Nothing Then Exit Sub
 
         C_Valuta = DCValute.SelectedValue
-        DCValute.Text = DCValute.SelectedItem.ToString
+        DCValute.Text = DCValute.GetItemText(DCValute.SelectedItem)
 
         DataCombo2.Focus()
     End Sub
@@ -633,7 +633,7 @@ contin8:
         If DCTipoAnagrafica.SelectedValue Is Nothing Then Exit Sub
 
         C_tipo = DCTipoAnagrafica.SelectedValue
-        DCTipoAnagrafica.Text = DCTipoAnagrafica.SelectedItem.ToString
+        DCTipoAnagrafica.Text = DCTipoAnagrafica.GetItemText(DCTipoAnagrafica.SelectedItem)
 
         DataCombo3.Focus()
     End Sub

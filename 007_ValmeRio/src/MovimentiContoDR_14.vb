@@ -161,7 +161,7 @@ Friend Class MovimentiContoDR_14
         ' The combo is the only place that sets the new branch. Command1 clears it back to 0 after
         ' saving, so another save needs a fresh pick.
         C_SedeAmm_Nuova = DataCombo4.SelectedValue
-        DataCombo4.Text = DataCombo4.SelectedItem.ToString
+        DataCombo4.Text = DataCombo4.GetItemText(DataCombo4.SelectedItem)
 
         Command1.Focus()
     End Sub

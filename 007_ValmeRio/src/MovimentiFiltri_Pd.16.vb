@@ -47,7 +47,7 @@ Partial Friend Class MovimentiFiltri_Pd
     Private Sub DcAreaBil_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DcAreaBil.SelectionChangeCommitted
         If DcAreaBil.SelectedValue Is Nothing Then Exit Sub
         C_Area = DcAreaBil.SelectedValue
-        DcAreaBil.Text = DcAreaBil.SelectedItem.ToString
+        DcAreaBil.Text = DcAreaBil.GetItemText(DcAreaBil.SelectedItem)
         Me.DataCombo1.Focus()
     End Sub
 
@@ -67,7 +67,7 @@ Partial Friend Class MovimentiFiltri_Pd
     Private Sub DCSedeComp_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles DCSedeComp.SelectionChangeCommitted
         If DCSedeComp.SelectedValue Is Nothing Then Exit Sub
         C_SedeComp = DCSedeComp.SelectedValue
-        DCSedeComp.Text = DCSedeComp.SelectedItem.ToString
+        DCSedeComp.Text = DCSedeComp.GetItemText(DCSedeComp.SelectedItem)
         ' Focus moves to the administrative site only when a site id was actually committed.
         If IsNothing.IsNt(C_SedeComp) Then Exit Sub
         Me.DCSedeAmm.Focus()
@@ -117,7 +117,7 @@ Partial Friend Class MovimentiFiltri_Pd
     Private Sub DCSedeAmm_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles DCSedeAmm.SelectionChangeCommitted
         If DCSedeAmm.SelectedValue Is Nothing Then Exit Sub
         C_SedeAmm = DCSedeAmm.SelectedValue
-        DCSedeAmm.Text = DCSedeAmm.SelectedItem.ToString
+        DCSedeAmm.Text = DCSedeAmm.GetItemText(DCSedeAmm.SelectedItem)
         If IsNothing.IsNt(C_SedeAmm) Then Exit Sub
         Me.Command2.Focus()
     End Sub
@@ -231,7 +231,7 @@ Partial Friend Class MovimentiFiltri_Pd
     Private Sub ComboBox1_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles ComboBox1.SelectionChangeCommitted
         If ComboBox1.SelectedValue Is Nothing Then Exit Sub
         C_SedeFiltra = ComboBox1.SelectedValue
-        ComboBox1.Text = ComboBox1.SelectedItem.ToString
+        ComboBox1.Text = ComboBox1.GetItemText(ComboBox1.SelectedItem)
         If IsNothing.IsNt(C_SedeFiltra) Then Exit Sub
         Me.DCSedeAmm.Focus()
     End Sub

@@ -10,7 +10,7 @@ Partial Friend Class MovimentiFiltri_Pd
         C_GruppoCee = DataComboCee.SelectedValue
         ' This text is only a placeholder. When the lookup finds a row it is replaced with the
         ' code-plus-caption form; otherwise it stays.
-        DataComboCee.Text = DataComboCee.SelectedItem.ToString
+        DataComboCee.Text = DataComboCee.GetItemText(DataComboCee.SelectedItem)
         If Not IsNt(C_GruppoCee) Then
             sql = " select  "
             sql = sql & vbCrLf & "idcodice +' ' +  conto as conto, idcodice, IDMacroContiCoge "

@@ -497,7 +497,7 @@ Partial Friend Class MovimentiFiltri_Pd
         If DcSedeErr.SelectedValue Is Nothing Then Exit Sub 'esce se non ci sono C_sede
         ' SelectedValue is converted implicitly to Double, so it must hold a numeric value.
         C_SedeErr = DcSedeErr.SelectedValue
-        DcSedeErr.Text = DcSedeErr.SelectedItem.ToString
+        DcSedeErr.Text = DcSedeErr.GetItemText(DcSedeErr.SelectedItem)
 
         ' The boxes are cleared so that a filter chosen for the previous branch is not reused for
         ' the new one. Setting CheckState from code does not raise Click, so CheckErrT_Click does

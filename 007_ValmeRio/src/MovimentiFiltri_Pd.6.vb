@@ -118,7 +118,7 @@ errore:
         If DataBItem.SelectedValue Is Nothing Then Return
         ' The budget item id is stored in C_Conto, not in C_gruppoMastro.
         C_Conto = CDbl(DataBItem.SelectedValue)
-        DataBItem.Text = DataBItem.SelectedItem.ToString
+        DataBItem.Text = DataBItem.GetItemText(DataBItem.SelectedItem)
         VisualizzaFiltri()
     End Sub
 
@@ -182,7 +182,7 @@ errore:
     Private Sub DataCombo1_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles DataCombo1.SelectionChangeCommitted
         If DataCombo1.SelectedValue Is Nothing Then Return
         C_Progetto = CDbl(DataCombo1.SelectedValue)
-        DataCombo1.Text = DataCombo1.SelectedItem.ToString
+        DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem)
         CaricaBItem()
         DataBItem.Focus()
     End Sub
@@ -203,7 +203,7 @@ errore:
         End If
         ' The badge is looked up only when IsNt(C_Fornitore) is false. Otherwise it stays empty.
         C_Fornitore = CDbl(DataContatti.SelectedValue)
-        DataContatti.Text = DataContatti.SelectedItem.ToString
+        DataContatti.Text = DataContatti.GetItemText(DataContatti.SelectedItem)
         On Error Resume Next
         C_Badge = ""
         If Not IsNt(C_Fornitore) Then
@@ -302,7 +302,7 @@ acapo:
     Private Sub DataConti_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles DataConti.SelectionChangeCommitted
         If DataConti.SelectedValue Is Nothing Then Return
         C_gruppoMastro = CDbl(DataConti.SelectedValue)
-        DataConti.Text = DataConti.SelectedItem.ToString
+        DataConti.Text = DataConti.GetItemText(DataConti.SelectedItem)
         VisualizzaFiltri()
         DataCombo1.Focus()
     End Sub

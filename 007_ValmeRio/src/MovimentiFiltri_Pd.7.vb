@@ -456,7 +456,7 @@ Partial Friend Class MovimentiFiltri_Pd
 	Private Sub DCSede_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DCSede.SelectionChangeCommitted
 		If DCSede.SelectedValue Is Nothing Then Return
 		C_Sede = DCSede.SelectedValue
-		DCSede.Text = DCSede.SelectedItem.ToString
+		DCSede.Text = DCSede.GetItemText(DCSede.SelectedItem)
 		' Changing the office resets the range fields to 0.
 		N_Inizio.Text = CStr(0)
 		N_Fine.Text = CStr(0)
@@ -488,7 +488,7 @@ Partial Friend Class MovimentiFiltri_Pd
 	Private Sub DCTipo1_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DcTipo1.SelectionChangeCommitted
 		If DcTipo1.SelectedValue Is Nothing Then Return
 		C_tipo = DcTipo1.SelectedValue
-		DcTipo1.Text = DcTipo1.SelectedItem.ToString
+		DcTipo1.Text = DcTipo1.GetItemText(DcTipo1.SelectedItem)
 		CaricaIdFornitori()
 		VisualizzaFiltri()
 	End Sub
@@ -520,7 +520,7 @@ Partial Friend Class MovimentiFiltri_Pd
 	Private Sub DCValute_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DCValute.SelectionChangeCommitted
 		If DCValute.SelectedValue Is Nothing Then Return
 		C_Valuta = DCValute.SelectedValue
-		DCValute.Text = DCValute.SelectedItem.ToString
+		DCValute.Text = DCValute.GetItemText(DCValute.SelectedItem)
 		VisualizzaFiltri()
 		DataCombo1.Focus()
 	End Sub

@@ -117,7 +117,7 @@ Partial Friend Class MovimentiFondi
         ' under Option Strict Off, so it must be numeric.
         If DataCombo2.SelectedValue Is Nothing Then Exit Sub
         C_SedeComp = DataCombo2.SelectedValue
-        DataCombo2.Text = DataCombo2.SelectedItem.ToString
+        DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
 
         CaricaCBValute(DCValute)
         CaricaCBLSedeAmm()
@@ -152,7 +152,7 @@ Partial Friend Class MovimentiFondi
         If DataCombo1.SelectedValue Is Nothing Then Exit Sub
 
         C_Progetto = DataCombo1.SelectedValue
-        DataCombo1.Text = DataCombo1.SelectedItem.ToString
+        DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem)
 
         ' Competence offices are rebuilt before administrative ones, because the
         ' administrative query filters on C_SedeComp. C_SedeComp is not reset here, so an
@@ -265,7 +265,7 @@ Partial Friend Class MovimentiFondi
     Private Sub DataSedeAmm_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataSedeAmm.SelectionChangeCommitted
         If DataSedeAmm.SelectedValue Is Nothing Then Exit Sub
         C_SedeAmm = DataSedeAmm.SelectedValue
-        DataSedeAmm.Text = DataSedeAmm.SelectedItem.ToString
+        DataSedeAmm.Text = DataSedeAmm.GetItemText(DataSedeAmm.SelectedItem)
 
         ' The item text is replaced with the city looked up by id in elencosedi.
         If IsNt(C_SedeAmm) = False Then DataSedeAmm.Text = CaricaValore("elencosedi", "città", "idSede", C_SedeAmm)
@@ -289,7 +289,7 @@ Partial Friend Class MovimentiFondi
     Private Sub DCValute_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DCValute.SelectionChangeCommitted
         If DCValute.SelectedValue Is Nothing Then Exit Sub
         C_Valuta = DCValute.SelectedValue
-        DCValute.Text = DCValute.SelectedItem.ToString
+        DCValute.Text = DCValute.GetItemText(DCValute.SelectedItem)
     End Sub
 
     Private Sub DCValute_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DCValute.Enter

@@ -310,7 +310,7 @@ L0:
             Exit Sub
         End If
         C_Sede = DataCombo2.SelectedValue
-        DataCombo2.Text = DataCombo2.SelectedItem.ToString
+        DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
         CaricaSedeAmm()
         DataSedeAmm.Focus()
 
@@ -608,7 +608,7 @@ L0:
             Exit Sub
         End If
         C_Conto = DCBItem.SelectedValue
-        DCBItem.Text = DCBItem.SelectedItem.ToString
+        DCBItem.Text = DCBItem.GetItemText(DCBItem.SelectedItem)
 
         If Not IsNt(C_Conto) Then Command2.Focus()
     End Sub
@@ -653,7 +653,7 @@ L0:
             Exit Sub
         End If
         C_Valuta = DCValute.SelectedValue
-        DCValute.Text = DCValute.SelectedItem.ToString
+        DCValute.Text = DCValute.GetItemText(DCValute.SelectedItem)
     End Sub
 
     Private Sub DCValute_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DCValute.Enter
@@ -2005,7 +2005,7 @@ L0:
         End If
         ' The text is then replaced by the looked-up city whenever the id passes IsNt.
         C_SedeAmm = DataSedeAmm.SelectedValue
-        DataSedeAmm.Text = DataSedeAmm.SelectedItem.ToString
+        DataSedeAmm.Text = DataSedeAmm.GetItemText(DataSedeAmm.SelectedItem)
 
         If IsNt(C_SedeAmm) = False Then
             DataSedeAmm.Text = CaricaValore("elencosedi", "città", "idSede", C_SedeAmm)

@@ -163,7 +163,7 @@ Partial Friend Class Movimenti_Apertura
         ' With no selected value, the filter id keeps its previous value and nothing is refreshed.
         If DcProgetto.SelectedValue Is Nothing Then Exit Sub
         C_progetto = DcProgetto.SelectedValue
-        DcProgetto.Text = DcProgetto.SelectedItem.ToString
+        DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
         If Check1.CheckState = System.Windows.Forms.CheckState.Checked Then
             RidimensionaSaldi()
         Else
@@ -209,7 +209,7 @@ Partial Friend Class Movimenti_Apertura
     Private Sub DcSedeComp_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DcSedeComp.SelectionChangeCommitted
         If DcSedeComp.SelectedValue Is Nothing Then Exit Sub
         C_SedeComp = DcSedeComp.SelectedValue
-        DcSedeComp.Text = DcSedeComp.SelectedItem.ToString
+        DcSedeComp.Text = DcSedeComp.GetItemText(DcSedeComp.SelectedItem)
 
         If Check1.CheckState = System.Windows.Forms.CheckState.Checked Then
             RidimensionaSaldi()
@@ -261,7 +261,7 @@ Partial Friend Class Movimenti_Apertura
     Private Sub DcSedeAmm_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DcSedeAmm.SelectionChangeCommitted
         If DcSedeAmm.SelectedValue Is Nothing Then Exit Sub
         C_SedeAmm = DcSedeAmm.SelectedValue
-        DcSedeAmm.Text = DcSedeAmm.SelectedItem.ToString
+        DcSedeAmm.Text = DcSedeAmm.GetItemText(DcSedeAmm.SelectedItem)
 
         If Check1.CheckState = System.Windows.Forms.CheckState.Checked Then
             RidimensionaSaldi()
@@ -305,7 +305,7 @@ Partial Friend Class Movimenti_Apertura
     Private Sub DcConto_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DcConto.SelectionChangeCommitted
         If DcConto.SelectedValue Is Nothing Then Exit Sub
         C_Conto = DcConto.SelectedValue
-        DcConto.Text = DcConto.SelectedItem.ToString
+        DcConto.Text = DcConto.GetItemText(DcConto.SelectedItem)
         If Check1.CheckState = System.Windows.Forms.CheckState.Checked Then
             RidimensionaSaldi()
         Else
@@ -344,7 +344,7 @@ Partial Friend Class Movimenti_Apertura
     Private Sub DcBadge_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DcBadge.SelectionChangeCommitted
         If DcBadge.SelectedValue Is Nothing Then Exit Sub
         C_Badge = DcBadge.SelectedValue
-        DcBadge.Text = DcBadge.SelectedItem.ToString
+        DcBadge.Text = DcBadge.GetItemText(DcBadge.SelectedItem)
         If Check1.CheckState = System.Windows.Forms.CheckState.Checked Then
             RidimensionaSaldi()
         Else
@@ -364,7 +364,7 @@ Partial Friend Class Movimenti_Apertura
     Private Sub DCValute_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DCValute.SelectionChangeCommitted
         If DCValute.SelectedValue Is Nothing Then Exit Sub
         C_Valuta = DCValute.SelectedValue
-        DCValute.Text = DCValute.SelectedItem.ToString
+        DCValute.Text = DCValute.GetItemText(DCValute.SelectedItem)
         ' The currency filter always refreshes the entries grid, whatever Check1 says.
         Ridimensiona()
     End Sub
@@ -395,7 +395,7 @@ Partial Friend Class Movimenti_Apertura
     Private Sub DcContatto_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DcContatto.SelectionChangeCommitted
         If DcContatto.SelectedValue Is Nothing Then Exit Sub
         C_Contatto = DcContatto.SelectedValue
-        DcContatto.Text = DcContatto.SelectedItem.ToString
+        DcContatto.Text = DcContatto.GetItemText(DcContatto.SelectedItem)
         If Check1.CheckState = System.Windows.Forms.CheckState.Checked Then
             RidimensionaSaldi()
         Else
@@ -475,7 +475,7 @@ Partial Friend Class Movimenti_Apertura
     Private Sub DcProgettoR_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DCProgettoR.SelectionChangeCommitted
         If DCProgettoR.SelectedValue Is Nothing Then Exit Sub
         C_progettoR = DCProgettoR.SelectedValue
-        DCProgettoR.Text = DCProgettoR.SelectedItem.ToString
+        DCProgettoR.Text = DCProgettoR.GetItemText(DCProgettoR.SelectedItem)
 
         ' The R filters refresh only the R list and ignore Check1.
         RidimensionaR()
@@ -509,7 +509,7 @@ Partial Friend Class Movimenti_Apertura
     Private Sub DcContoR_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DcContoR.SelectionChangeCommitted
         If DcContoR.SelectedValue Is Nothing Then Exit Sub
         C_ContoR = DcContoR.SelectedValue
-        DcContoR.Text = DcContoR.SelectedItem.ToString
+        DcContoR.Text = DcContoR.GetItemText(DcContoR.SelectedItem)
 
         RidimensionaR()
     End Sub
@@ -543,7 +543,7 @@ Partial Friend Class Movimenti_Apertura
     Private Sub DcContattoR_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DcContattoR.SelectionChangeCommitted
         If DcContattoR.SelectedValue Is Nothing Then Exit Sub
         C_ContattoR = DcContattoR.SelectedValue
-        DcContattoR.Text = DcContattoR.SelectedItem.ToString
+        DcContattoR.Text = DcContattoR.GetItemText(DcContattoR.SelectedItem)
 
         RidimensionaR()
     End Sub

@@ -651,7 +651,7 @@ Partial Friend Class Movimenti_contoExtra
         If DataCombo1.SelectedValue Is Nothing Then Exit Sub
 
         Id_Progetto = DataCombo1.SelectedValue
-        DataCombo1.Text = DataCombo1.SelectedItem.ToString
+        DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem)
 
         ' For a project id above 10000001, the branch comes from the project and its name is
         ' shown. Otherwise the branch combo is enabled and focused for a manual choice.
@@ -693,7 +693,7 @@ Partial Friend Class Movimenti_contoExtra
 
         If DataCombo2.SelectedValue Is Nothing Then Exit Sub
         C_SedeCompetenza = DataCombo2.SelectedValue
-        DataCombo2.Text = DataCombo2.SelectedItem.ToString
+        DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
         Ridimensiona()
     End Sub
 
@@ -1155,7 +1155,7 @@ Partial Friend Class Movimenti_contoExtra
         If DCValute.SelectedValue Is Nothing Then Exit Sub
         C_Valuta = DCValute.SelectedValue
 
-        DCValute.Text = DCValute.SelectedItem.ToString
+        DCValute.Text = DCValute.GetItemText(DCValute.SelectedItem)
         Ridimensiona()
     End Sub
 

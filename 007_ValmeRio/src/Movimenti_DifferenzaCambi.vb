@@ -81,7 +81,7 @@ Errore_Reindex:
 		End If
 		On Error Resume Next
         C_Valuta = DataCombo2.SelectedValue
-        DataCombo2.Text = DataCombo2.SelectedItem.ToString
+        DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
 		Ridimensiona()
         ' Only a currency selection recalculates the totals; project and branch selections reload
         ' the grid alone.
@@ -116,7 +116,7 @@ Errore_Reindex:
 		End If
 		On Error Resume Next
         C_Sede = DataCombo3.SelectedValue
-        DataCombo3.Text = DataCombo3.SelectedItem.ToString
+        DataCombo3.Text = DataCombo3.GetItemText(DataCombo3.SelectedItem)
 		Ridimensiona()
         DataGrid1.Focus()
 		
@@ -146,7 +146,7 @@ Errore_Reindex:
             Exit Sub
         End If
         Id_Progetto = DcProgettoL.SelectedValue
-        DcProgettoL.Text = DcProgettoL.SelectedItem.ToString
+        DcProgettoL.Text = DcProgettoL.GetItemText(DcProgettoL.SelectedItem)
         If Not IsNt(Id_Progetto) Then
             ' The text shown is replaced with the short title looked up by id rather than the list
             ' item text.

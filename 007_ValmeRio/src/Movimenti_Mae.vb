@@ -274,7 +274,7 @@ Friend Class Movimenti_Mae
         On Error Resume Next
         ' A committed choice filters the list on that currency and reloads it.
         C_Valuta = DataCombo2.SelectedValue
-        DataCombo2.Text = DataCombo2.SelectedItem.ToString
+        DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
 
         Ridimensiona()
 

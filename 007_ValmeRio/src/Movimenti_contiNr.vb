@@ -274,7 +274,7 @@ Friend Class Movimenti_contiNr
         If DataCombo1.SelectedValue Is Nothing Then
         Else
             Id_Progetto = DataCombo1.SelectedValue
-            DataCombo1.Text = DataCombo1.SelectedItem.ToString
+            DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem)
             Ridimensiona()
         End If
     End Sub
@@ -299,7 +299,7 @@ Friend Class Movimenti_contiNr
         If DataCombo2.SelectedValue Is Nothing Then
         Else
             C_SedeCompetenza = DataCombo2.SelectedValue
-            DataCombo2.Text = DataCombo2.SelectedItem.ToString
+            DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
             Ridimensiona()
         End If
     End Sub
@@ -336,7 +336,7 @@ Friend Class Movimenti_contiNr
         If DataCombo3.SelectedValue Is Nothing Then
         Else
             C_SedeAmm = DataCombo3.SelectedValue
-            DataCombo3.Text = DataCombo3.SelectedItem.ToString
+            DataCombo3.Text = DataCombo3.GetItemText(DataCombo3.SelectedItem)
             Ridimensiona()
         End If
     End Sub
@@ -367,7 +367,7 @@ Friend Class Movimenti_contiNr
         If DataCombo4.SelectedValue Is Nothing Then
         Else
             C_Conto = DataCombo4.SelectedValue
-            DataCombo4.Text = DataCombo4.SelectedItem.ToString
+            DataCombo4.Text = DataCombo4.GetItemText(DataCombo4.SelectedItem)
             Ridimensiona()
         End If
     End Sub
@@ -393,7 +393,7 @@ Friend Class Movimenti_contiNr
         If DataCombo8.SelectedValue Is Nothing Then
         Else
             C_Badge = DataCombo8.SelectedValue
-            DataCombo8.Text = DataCombo8.SelectedItem.ToString
+            DataCombo8.Text = DataCombo8.GetItemText(DataCombo8.SelectedItem)
             Ridimensiona()
         End If
     End Sub
@@ -409,7 +409,7 @@ Friend Class Movimenti_contiNr
         If DCValute.SelectedValue Is Nothing Then
         Else
             C_Valuta = DCValute.SelectedValue
-            DCValute.Text = DCValute.SelectedItem.ToString
+            DCValute.Text = DCValute.GetItemText(DCValute.SelectedItem)
             Ridimensiona()
         End If
     End Sub

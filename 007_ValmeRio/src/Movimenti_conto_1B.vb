@@ -70,7 +70,7 @@ Partial Friend Class Movimenti_conto_1B
 		If DataCombo1.SelectedValue Is Nothing Then Exit Sub
 
 		C_Progetto = DataCombo1.SelectedValue
-		DataCombo1.Text = DataCombo1.SelectedItem.ToString
+		DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem)
 
 		Ridimensiona()
 	End Sub
@@ -98,7 +98,7 @@ Partial Friend Class Movimenti_conto_1B
 
 		On Error Resume Next
 		Id_FiltraC = DataCombo3.SelectedValue
-		DataCombo3.Text = DataCombo3.SelectedItem.ToString
+		DataCombo3.Text = DataCombo3.GetItemText(DataCombo3.SelectedItem)
 		Ridimensiona()
 	End Sub
 
@@ -183,7 +183,7 @@ Partial Friend Class Movimenti_conto_1B
 		If DCValute.SelectedValue Is Nothing Then Exit Sub
 
 		C_Valuta = DCValute.SelectedValue
-		DCValute.Text = DCValute.SelectedItem.ToString
+		DCValute.Text = DCValute.GetItemText(DCValute.SelectedItem)
 		Ridimensiona()
 	End Sub
 
@@ -282,7 +282,7 @@ L0:
 
 		On Error Resume Next
 		Id_FiltraI = DataCombo7.SelectedValue
-		DataCombo7.Text = DataCombo7.SelectedItem.ToString
+		DataCombo7.Text = DataCombo7.GetItemText(DataCombo7.SelectedItem)
 		Ridimensiona()
 	End Sub
 
@@ -311,7 +311,7 @@ L0:
 
 		On Error Resume Next
 		Id_FiltraA = DataCombo6.SelectedValue
-		DataCombo6.Text = DataCombo6.SelectedItem.ToString
+		DataCombo6.Text = DataCombo6.GetItemText(DataCombo6.SelectedItem)
 		Ridimensiona()
 	End Sub
 

@@ -66,7 +66,7 @@ Partial Friend Class NoteDebitoProgetto
 	Private Sub DCBItem_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DCBItem.SelectionChangeCommitted
 		If DCBItem.SelectedValue Is Nothing Then Exit Sub
 		C_Conto = DCBItem.SelectedValue
-		DCBItem.Text = DCBItem.SelectedItem.ToString()
+		DCBItem.Text = DCBItem.GetItemText(DCBItem.SelectedItem)
 		' Focus moves to the rate only when IsNt does not hold for the account.
 		If IsNt(C_Conto) = False Then
 			QuotaForfait.Focus()

@@ -70,7 +70,7 @@ Friend Class NoteDebitoProgettoCorreggi
             Exit Sub
         End If
         C_Conto = CDbl(Me.DCBItem.SelectedValue)
-        Me.DCBItem.Text = Me.DCBItem.SelectedItem.ToString
+        Me.DCBItem.Text = Me.DCBItem.GetItemText(Me.DCBItem.SelectedItem)
 
         If IsNt(C_Conto) = False Then
             Me.quotaForfait.Focus()
@@ -469,7 +469,7 @@ Friend Class NoteDebitoProgettoCorreggi
             Exit Sub
         Else
             C_Contatto = CDbl(Me.DataCombo2.SelectedValue)
-            Me.DataCombo2.Text = Me.DataCombo2.SelectedItem.ToString
+            Me.DataCombo2.Text = Me.DataCombo2.GetItemText(Me.DataCombo2.SelectedItem)
 
             On Error Resume Next
         End If

@@ -111,7 +111,7 @@ Friend Class PagamentiEmissione
 			' The selected value becomes Id_banca. The rest follows the same steps as the
 			' Enter/Tab path.
 			Id_banca = CDbl(DataCombo1.SelectedValue)
-			DataCombo1.Text = DataCombo1.SelectedItem.ToString
+			DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem)
 			C_val = 0
 			CheckSepa.CheckState = System.Windows.Forms.CheckState.Unchecked
 			CheckEuro.CheckState = System.Windows.Forms.CheckState.Unchecked

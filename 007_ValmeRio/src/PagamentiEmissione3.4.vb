@@ -193,7 +193,7 @@ Partial Friend Class PagamentiEmissione3
         ' the other ids.
         C_banca = DCBanca.SelectedValue
 
-        DCBanca.Text = DCBanca.SelectedItem.ToString
+        DCBanca.Text = DCBanca.GetItemText(DCBanca.SelectedItem)
 
         VisualizzaBanca()
         IbanSwift.Focus()

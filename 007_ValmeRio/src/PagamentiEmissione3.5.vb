@@ -126,7 +126,7 @@ Partial Friend Class PagamentiEmissione3
         ' Under Option Strict Off the value is converted to Double, which fails if it is not
         ' numeric.
         C_sedeCom = ComboSede.SelectedValue
-        ComboSede.Text = ComboSede.SelectedItem.ToString
+        ComboSede.Text = ComboSede.GetItemText(ComboSede.SelectedItem)
         If IsNothing.IsNt(C_SedeAmm) Then C_SedeAmm = Id_SedeGlobale
         DCBItem.Focus()
     End Sub
@@ -256,7 +256,7 @@ Partial Friend Class PagamentiEmissione3
             Exit Sub
         End If
         C_Conto = DCBItem.SelectedValue
-        DCBItem.Text = DCBItem.SelectedItem.ToString
+        DCBItem.Text = DCBItem.GetItemText(DCBItem.SelectedItem)
 
         ' Currency and contacts are only enabled once an account is set.
         If IsNothing.IsNt(C_Conto) Then
@@ -347,7 +347,7 @@ Partial Friend Class PagamentiEmissione3
         End If
         On Error Resume Next
         C_Fornitore = DcContatti.SelectedValue
-        DcContatti.Text = DcContatti.SelectedItem.ToString
+        DcContatti.Text = DcContatti.GetItemText(DcContatti.SelectedItem)
         ' This is the contact's own ledger account. When no account has been chosen yet, it also
         ' becomes the chosen account.
         C_contoF = F_IdContoContatti(C_Fornitore)

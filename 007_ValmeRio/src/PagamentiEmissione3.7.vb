@@ -282,7 +282,7 @@ errori:
         On Error GoTo Saven
 Saven:
         C_Valuta = DcValute.SelectedValue
-        DcValute.Text = DcValute.SelectedItem.ToString
+        DcValute.Text = DcValute.GetItemText(DcValute.SelectedItem)
         If IsNothing.IsNt(C_Valuta) Then Exit Sub
         ' The 1001 currency starts from Importo; other currencies start from the currency amount.
         If C_Valuta = 1001 Then

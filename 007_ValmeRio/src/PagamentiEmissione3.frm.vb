@@ -172,7 +172,7 @@ Partial Friend Class PagamentiEmissione3
         If DcBitemRF.SelectedValue Is Nothing Then
         Else
             C_ContoRF = DcBitemRF.SelectedValue
-            DcBitemRF.Text = DcBitemRF.SelectedItem.ToString
+            DcBitemRF.Text = DcBitemRF.GetItemText(DcBitemRF.SelectedItem)
             RitenutaFiscale.Enabled = True
             RitenutaFiscale.Focus()
         End If
@@ -295,7 +295,7 @@ vai:
         If DataTipoAnagr.SelectedValue Is Nothing Then
         Else
             C_tipo_contatto = DataTipoAnagr.SelectedValue
-            DataTipoAnagr.Text = DataTipoAnagr.SelectedItem.ToString
+            DataTipoAnagr.Text = DataTipoAnagr.GetItemText(DataTipoAnagr.SelectedItem)
             Indirizzo.Focus()
         End If
     End Sub
@@ -372,7 +372,7 @@ vai:
         If DataCombo2.SelectedValue Is Nothing Then
         Else
             C_Stato = DataCombo2.SelectedValue
-            DataCombo2.Text = DataCombo2.SelectedItem.ToString
+            DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
             Codice_fiscale.Focus()
         End If
     End Sub

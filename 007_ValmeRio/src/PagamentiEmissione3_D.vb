@@ -307,7 +307,7 @@ L0: MsgBox(Err.Description)
 
 		If DcProgetto.SelectedValue Is Nothing Then Exit Sub
 		C_progR = DcProgetto.SelectedValue
-		DcProgetto.Text = DcProgetto.SelectedItem.ToString
+		DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
 		If IsNt(C_progR) = False Then
 			Me.Cursor = System.Windows.Forms.Cursors.Default
 			' Only ids above 10000001 take their office from the project, so 10000001 itself keeps

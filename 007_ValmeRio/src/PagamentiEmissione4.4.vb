@@ -229,7 +229,7 @@ Partial Friend Class PagamentiEmissione4
         ' C_banca would fail.
         If DCBanca.SelectedValue Is Nothing Then Exit Sub
         C_banca = DCBanca.SelectedValue
-        DCBanca.Text = DCBanca.SelectedItem.ToString
+        DCBanca.Text = DCBanca.GetItemText(DCBanca.SelectedItem)
         VisualizzaBanca()
         IbanSwift.Focus()
     End Sub

@@ -15,7 +15,7 @@ Partial Friend Class PagamentiEmissione4
     Private Sub DcProgetto_SelectionChangeCommitted(ByVal sender As Object, ByVal e As EventArgs) Handles DcProgetto.SelectionChangeCommitted
         If DcProgetto.SelectedValue Is Nothing Then Exit Sub
         C_progR = DcProgetto.SelectedValue
-        DcProgetto.Text = DcProgetto.SelectedItem.ToString
+        DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
         If Not IsNothing.IsNt(C_progR) Then
             Me.Cursor = System.Windows.Forms.Cursors.Default
             If C_progR > 10000000 Then C_sedeCom = Funzioni.Sede_progetto(C_progR)
@@ -128,7 +128,7 @@ Partial Friend Class PagamentiEmissione4
     Private Sub ComboSede_SelectionChangeCommitted(ByVal sender As Object, ByVal e As EventArgs) Handles ComboSede.SelectionChangeCommitted
         If ComboSede.SelectedValue Is Nothing Then Exit Sub
         C_sedeCom = CDbl(ComboSede.SelectedValue)
-        ComboSede.Text = ComboSede.SelectedItem.ToString
+        ComboSede.Text = ComboSede.GetItemText(ComboSede.SelectedItem)
 
         DcStati.Focus()
 
@@ -208,7 +208,7 @@ Partial Friend Class PagamentiEmissione4
     Private Sub DCBitem_SelectionChangeCommitted(ByVal sender As Object, ByVal e As EventArgs) Handles DCBItem.SelectionChangeCommitted
         If DCBItem.SelectedValue Is Nothing Then Exit Sub
         C_Conto = DCBItem.SelectedValue
-        DCBItem.Text = DCBItem.SelectedItem.ToString
+        DCBItem.Text = DCBItem.GetItemText(DCBItem.SelectedItem)
 
             If Not IsNothing.IsNt(C_Conto) Then
                 DcValute.Enabled = True
@@ -364,7 +364,7 @@ Partial Friend Class PagamentiEmissione4
     Private Sub DcStati_SelectionChangeCommitted(ByVal sender As Object, ByVal e As EventArgs) Handles DcStati.SelectionChangeCommitted
         If DcStati.SelectedValue Is Nothing Then Exit Sub
         C_Stato = DcStati.SelectedValue
-        DcStati.Text = DcStati.SelectedItem.ToString
+        DcStati.Text = DcStati.GetItemText(DcStati.SelectedItem)
         Description.Focus()
     End Sub
 	

@@ -303,7 +303,7 @@ L0:
 L0: 
 		C_Valuta = DcValute.SelectedValue
 		
-		DcValute.Text = DcValute.SelectedItem.ToString
+		DcValute.Text = DcValute.GetItemText(DcValute.SelectedItem)
 		
 		If IsNothing.IsNt(C_Valuta) Then Exit Sub
 		' With currency 1001 the euro amount is typed directly. Any other currency goes to the

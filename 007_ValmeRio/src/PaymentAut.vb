@@ -794,7 +794,7 @@ EventExitSub:
             Exit Sub
         End If
         C_Valuta = DCValute.SelectedValue
-        DCValute.Text = DCValute.SelectedItem.ToString
+        DCValute.Text = DCValute.GetItemText(DCValute.SelectedItem)
 
         If IsNt(C_Valuta) = False Then
             DCValute.Text = CaricaValore("valute", "descrizione", "id", C_Valuta)

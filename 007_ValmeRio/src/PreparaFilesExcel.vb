@@ -26,7 +26,7 @@ Friend Class PreparaFilesExcel
 		End If
 		' Id_Progetto is the value used by Carica_Budget and the export.
 		Id_Progetto = DcProgetto.SelectedValue
-		DcProgetto.Text = Me.DcProgetto.SelectedItem.ToString
+		DcProgetto.Text = Me.DcProgetto.GetItemText(Me.DcProgetto.SelectedItem)
         anno.Focus()
     End Sub
 

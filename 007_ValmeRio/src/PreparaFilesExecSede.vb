@@ -16,7 +16,7 @@ Friend Class PreparaFilesExecSede
 		' With no bound value for the chosen item, stop before CDbl is reached.
 		If DCSede.SelectedValue Is Nothing Then Exit Sub
 		Id_sede = CDbl(DCSede.SelectedValue)
-		DCSede.Text = DCSede.SelectedItem.ToString
+		DCSede.Text = DCSede.GetItemText(DCSede.SelectedItem)
 		If Not IsNt(CType(C_Sede, Object)) Then
 			DCSede.Text = CaricaValore("elencosedi", "città", "idsede", Id_sede)
 

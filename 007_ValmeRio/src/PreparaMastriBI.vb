@@ -519,7 +519,7 @@ Errore:
         If DataCombo3.SelectedValue Is Nothing Then Exit Sub
         Id_Progetto = DataCombo3.SelectedValue
         ' The combo's text is set to the chosen item so it stays shown after focus moves on.
-        DataCombo3.Text = DataCombo3.SelectedItem.ToString
+        DataCombo3.Text = DataCombo3.GetItemText(DataCombo3.SelectedItem)
         Command24.Enabled = True
         Command2.Enabled = True
         Command1.Enabled = True

@@ -69,7 +69,7 @@ Friend Class PreparabilancioDonor
 			Exit Sub
 		End If
         C_Progetto = DcProgetto.SelectedValue
-		DcProgetto.Text = DcProgetto.SelectedItem.ToString
+		DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
         C_Stato = 0
         C_Sede = 0
 		DcStato.Text = ""
@@ -82,7 +82,7 @@ Friend Class PreparabilancioDonor
 			Exit Sub
 		End If
         C_Stato = DcStato.SelectedValue
-		DcStato.Text = DcStato.SelectedItem.ToString
+		DcStato.Text = DcStato.GetItemText(DcStato.SelectedItem)
         C_Progetto = 0
         C_Sede = 0
 		DcProgetto.Text = ""
@@ -127,7 +127,7 @@ Friend Class PreparabilancioDonor
 			Exit Sub
 		End If
         C_Sede = ComboSede.SelectedValue
-		ComboSede.Text = ComboSede.SelectedItem.ToString
+		ComboSede.Text = ComboSede.GetItemText(ComboSede.SelectedItem)
         C_Stato = 0
         C_Progetto = 0
 		DcProgetto.Text = ""

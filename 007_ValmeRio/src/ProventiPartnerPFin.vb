@@ -286,7 +286,7 @@ Partial Friend Class ProventiPartnerPFin
         ' Returning early leaves C_Progetto unchanged.
         If DcProgetto.SelectedValue Is Nothing Then Return
         C_Progetto = DcProgetto.SelectedValue
-        DcProgetto.Text = DcProgetto.SelectedItem.ToString()
+        DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
         ' Reloads the grid for the chosen project and refreshes the donor totals.
         Ridimensiona()
         DcTipoContributo.Focus()
@@ -363,7 +363,7 @@ l0:
         If DcValuta.SelectedValue Is Nothing Then Return
         ' Salvataggio uses both C_Valuta and the text of DcValuta, so both are set here.
         C_Valuta = DcValuta.SelectedValue
-        DcValuta.Text = DcValuta.SelectedItem.ToString()
+        DcValuta.Text = DcValuta.GetItemText(DcValuta.SelectedItem)
         Precedente.Focus()
     End Sub
     Private Sub DcValuta_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DcValuta.Enter
@@ -379,7 +379,7 @@ l0:
     Private Sub ComboSede_SelectionChangeCommitted(ByVal sender As Object, ByVal e As EventArgs) Handles ComboSede.SelectionChangeCommitted
         If ComboSede.SelectedValue Is Nothing Then Return
         C_SedeCompetenza = ComboSede.SelectedValue
-        ComboSede.Text = ComboSede.SelectedItem.ToString()
+        ComboSede.Text = ComboSede.GetItemText(ComboSede.SelectedItem)
         ' Focus moves on to the description only once an office is set.
         If Not IsNt(C_SedeCompetenza) Then
             Descrizione.Focus()
@@ -652,7 +652,7 @@ L0:
     Private Sub DcTipoContributo_SelectionChangeCommitted(ByVal sender As Object, ByVal e As EventArgs) Handles DcTipoContributo.SelectionChangeCommitted
         If DcTipoContributo.SelectedValue Is Nothing Then Return
         C_tipocontributo = DcTipoContributo.SelectedValue
-        DcTipoContributo.Text = DcTipoContributo.SelectedItem.ToString()
+        DcTipoContributo.Text = DcTipoContributo.GetItemText(DcTipoContributo.SelectedItem)
         ComboSede.Focus()
     End Sub
     Private Sub Mese0_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Mese0.Enter
@@ -1024,7 +1024,7 @@ L0:
         If DcBitem2.SelectedValue Is Nothing Then Return
         ' Choosing an account moves focus on to the contribution type.
         C_Conto = DcBitem2.SelectedValue
-        DcBitem2.Text = DcBitem2.SelectedItem.ToString()
+        DcBitem2.Text = DcBitem2.GetItemText(DcBitem2.SelectedItem)
         DcTipoContributo.Focus()
     End Sub
     Private Sub DCBItem2_KeyPress(ByVal eventSender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DcBitem2.KeyPress

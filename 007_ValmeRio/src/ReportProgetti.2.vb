@@ -256,7 +256,7 @@ Partial Friend Class ReportProgetti
 	Private Sub DcProgettoL_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DcProgettoL.SelectionChangeCommitted
 		If DcProgettoL.SelectedValue Is Nothing Then Exit Sub
 		Id_Progetto = DcProgettoL.SelectedValue
-		DcProgettoL.Text = DcProgettoL.SelectedItem.ToString
+		DcProgettoL.Text = DcProgettoL.GetItemText(DcProgettoL.SelectedItem)
 		Stringa = CStr(DataInizio)
 		
 		Carica_combo()
@@ -309,7 +309,7 @@ Partial Friend Class ReportProgetti
 		If DCInterim.SelectedValue Is Nothing Then Exit Sub
 		' The value member is Periodo and the displayed text is the report date.
 		Id_periodo = DCInterim.SelectedValue
-		DCInterim.Text = DCInterim.SelectedItem.ToString
+		DCInterim.Text = DCInterim.GetItemText(DCInterim.SelectedItem)
 		If IsDate(DCInterim.Text) Then
 			DataFine = DCInterim.Text
 		Else

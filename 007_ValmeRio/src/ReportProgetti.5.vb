@@ -72,7 +72,7 @@ Partial Friend Class ReportProgetti
 		If DataCombo3.SelectedValue Is Nothing Then Exit Sub
 		Id_Valuta = 1001
 		Id_Valuta = DataCombo3.SelectedValue
-		DataCombo3.Text = DataCombo3.SelectedItem.ToString
+		DataCombo3.Text = DataCombo3.GetItemText(DataCombo3.SelectedItem)
 		Command4.Focus()
 	End Sub
 	Private Sub DataCombo3_KeyPress(ByVal eventSender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DataCombo3.KeyPress

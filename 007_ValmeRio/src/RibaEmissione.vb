@@ -33,7 +33,7 @@ Partial Friend Class RibaEmissione
         ' Only a committed selection changes the account. Typed text alone is handled by the
         ' KeyPress handler.
         Id_ContoBanca = DCBItem.SelectedValue
-        DCBItem.Text = DCBItem.SelectedItem.ToString
+        DCBItem.Text = DCBItem.GetItemText(DCBItem.SelectedItem)
         CalcolaTotale()
         Data.Focus()
     End Sub

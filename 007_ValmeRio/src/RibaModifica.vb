@@ -15,7 +15,7 @@ Friend Class RibaModifica
         If DCContatti.SelectedValue Is Nothing Then Exit Sub
 
         Id_Fornitore = DCContatti.SelectedValue
-        DCContatti.Text = DCContatti.SelectedItem.ToString
+        DCContatti.Text = DCContatti.GetItemText(DCContatti.SelectedItem)
         Ridimensiona()
     End Sub
 

@@ -872,7 +872,7 @@ Errore_Update_colonne:
             Exit Sub
         End If
         C_Tipoanagrafica = CInt(DataCombo1.SelectedValue)
-        DataCombo1.Text = DataCombo1.SelectedItem.ToString
+        DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem)
         Cursor = System.Windows.Forms.Cursors.AppStarting
         Ridimensiona()
         Nome.Focus()
@@ -896,7 +896,7 @@ Errore_Update_colonne:
             Exit Sub
         End If
         C_Stato = CInt(DataCombo2.SelectedValue)
-        DataCombo2.Text = DataCombo2.SelectedItem.ToString
+        DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
         Ridimensiona()
     End Sub
     Private Sub DataCombo3_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataCombo3.SelectionChangeCommitted
@@ -910,7 +910,7 @@ Errore_Update_colonne:
             Exit Sub
         End If
         C_Sede = CInt(DataCombo3.SelectedValue)
-        DataCombo3.Text = DataCombo3.SelectedItem.ToString
+        DataCombo3.Text = DataCombo3.GetItemText(DataCombo3.SelectedItem)
         Ridimensiona()
     End Sub
     ''' <summary>

@@ -329,7 +329,7 @@ Partial Friend Class RipartizioneSpese
 
 		If DataCombo1.SelectedValue Is Nothing Then Exit Sub
 		C_Sede = DataCombo1.SelectedValue
-		DataCombo1.Text = DataCombo1.SelectedItem.ToString
+		DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem)
 		If IsNt(C_Sede) Then Exit Sub
 		Me.Cursor = System.Windows.Forms.Cursors.AppStarting
 
@@ -410,7 +410,7 @@ Partial Friend Class RipartizioneSpese
 		' Contact and account filters add up. Choosing an account keeps any contact chosen
 		' earlier, and both stay in effect until the form loads again.
 		C_Conto = DataCombo3.SelectedValue
-		DataCombo3.Text = DataCombo3.SelectedItem.ToString
+		DataCombo3.Text = DataCombo3.GetItemText(DataCombo3.SelectedItem)
 		' Setting CheckState in code does not raise Check1.Click, so the financial list is loaded
 		' directly below.
 		Check1.CheckState = System.Windows.Forms.CheckState.Checked
@@ -430,7 +430,7 @@ Partial Friend Class RipartizioneSpese
 		If DataCombo2.SelectedValue Is Nothing Then Exit Sub
 		C_Contatto = 0
 		C_Contatto = DataCombo2.SelectedValue
-		DataCombo2.Text = DataCombo2.SelectedItem.ToString
+		DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
 		Check1.CheckState = System.Windows.Forms.CheckState.Checked
 
 		CaricaMovimentiFin()

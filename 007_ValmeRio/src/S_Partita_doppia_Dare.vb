@@ -210,7 +210,7 @@ Partial Friend Class S_Partita_doppia_Dare
     Private Sub DataCombo3_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DataCombo3.SelectionChangeCommitted
         If DataCombo3.SelectedValue Is Nothing Then Exit Sub
         C_fornitore_2 = DataCombo3.SelectedValue
-        DataCombo3.Text = DataCombo3.SelectedItem.ToString
+        DataCombo3.Text = DataCombo3.GetItemText(DataCombo3.SelectedItem)
         Command1.Enabled = True
         Command1.Focus()
     End Sub
@@ -405,7 +405,7 @@ Partial Friend Class S_Partita_doppia_Dare
         On Error Resume Next
 
         C_conto_2 = DCBItem.SelectedValue
-        DCBItem.Text = DCBItem.SelectedItem.ToString
+        DCBItem.Text = DCBItem.GetItemText(DCBItem.SelectedItem)
         C_IdGruppo_2 = Conto_Collegato(C_conto_2)
         If Not IsNt(C_conto_2) Then
 
@@ -554,7 +554,7 @@ Partial Friend Class S_Partita_doppia_Dare
 
         If ComboSede.SelectedValue Is Nothing Then Exit Sub
         C_SedeCompetenza = ComboSede.SelectedValue
-        ComboSede.Text = ComboSede.SelectedItem.ToString
+        ComboSede.Text = ComboSede.GetItemText(ComboSede.SelectedItem)
 
         If IsNt(Id_SedeAmm) Then
             Id_SedeAmm = Id_SedeGlobale
@@ -645,7 +645,7 @@ Partial Friend Class S_Partita_doppia_Dare
         Me.Cursor = Cursors.Default
 
         C_progetto_2 = DcProgetto.SelectedValue
-        DcProgetto.Text = DcProgetto.SelectedItem.ToString
+        DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
 
         If Not IsNt(C_progetto_2) And C_progetto_2 > 10000001 Then
             C_SedeCompetenza = Sede_progetto(C_progetto_2)
@@ -672,7 +672,7 @@ Partial Friend Class S_Partita_doppia_Dare
         If ComboSedeAmm.SelectedValue Is Nothing Then Exit Sub
         Id_SedeAmm = ComboSedeAmm.SelectedValue
 
-        ComboSedeAmm.Text = ComboSedeAmm.SelectedItem.ToString
+        ComboSedeAmm.Text = ComboSedeAmm.GetItemText(ComboSedeAmm.SelectedItem)
         If Not IsNt(Id_SedeAmm) Then
 
             Data.Focus()

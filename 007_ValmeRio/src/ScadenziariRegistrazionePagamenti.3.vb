@@ -177,7 +177,7 @@ Partial Friend Class ScadenziariRegistrazionePagamenti
         End If
         ' Only a committed selection from the list sets the account. Typed text alone does not.
         C_IdConto = DCBItem.SelectedValue
-        DCBItem.Text = DCBItem.SelectedItem.ToString
+        DCBItem.Text = DCBItem.GetItemText(DCBItem.SelectedItem)
         Ref_Nr.Focus()
 
     End Sub

@@ -8,7 +8,7 @@ Friend Class Scegli_Badge
         If DCContatti.SelectedValue Is Nothing Then Exit Sub
 
         Id_Badge = DCContatti.SelectedValue
-        DCContatti.Text = DCContatti.SelectedItem.ToString
+        DCContatti.Text = DCContatti.GetItemText(DCContatti.SelectedItem)
         TestoBadge.Text = F_Badge(Id_Badge)
         N_Badge = TestoBadge.Text
         If IsLd("i_partita_doppia_ConValuta") Then

@@ -39,7 +39,7 @@ Friend Class Scegli_Conto
     Private Sub DCBItem_SelectionChangeCommitted(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DCBItem.SelectionChangeCommitted
         If DCBItem.SelectedValue Is Nothing Then Exit Sub
         C_Conto = DCBItem.SelectedValue
-        DCBItem.Text = DCBItem.SelectedItem.ToString
+        DCBItem.Text = DCBItem.GetItemText(DCBItem.SelectedItem)
         If (Not IsNothing.IsNt(CDbl(C_Conto))) Then
             Salvataggio()
             ' Focusing Command4 fires its Enter handler, which closes the form, so committing a

@@ -21,7 +21,7 @@ Partial Friend Class Scegli_Fatture
         ' Option Strict is Off, so the value is converted implicitly to Id_Cliente's type.
         Id_Cliente = DCContatti.SelectedValue
 
-        DCContatti.Text = DCContatti.SelectedItem.ToString
+        DCContatti.Text = DCContatti.GetItemText(DCContatti.SelectedItem)
         Datainizio.Focus()
 
     End Sub

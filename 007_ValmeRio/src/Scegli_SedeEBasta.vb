@@ -12,7 +12,7 @@ Friend Class Scegli_SedeEBasta
             Exit Sub
         End If
         F_sede = DCSede.SelectedValue
-        DCSede.Text = DCSede.SelectedItem.ToString
+        DCSede.Text = DCSede.GetItemText(DCSede.SelectedItem)
         If IsLd("Avvio_Anagrafica") Then
             Button5.Focus()
         End If

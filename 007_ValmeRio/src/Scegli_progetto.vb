@@ -14,7 +14,7 @@ Partial Friend Class Scegli_progetto
 		' Exit when the item carries no value, so Id_Progetto keeps its previous project.
 		If DcProgettoL.SelectedValue Is Nothing Then Exit Sub
         Id_Progetto = DcProgettoL.SelectedValue
-        DcProgettoL.Text = DcProgettoL.SelectedItem.ToString()
+        DcProgettoL.Text = DcProgettoL.GetItemText(DcProgettoL.SelectedItem)
         Datainizio.Focus()
     End Sub
 

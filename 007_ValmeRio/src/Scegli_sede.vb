@@ -10,7 +10,7 @@ Friend Class Scegli_sede
         ' text is set in code.
         If DCSede.SelectedValue Is Nothing Then Exit Sub
         C_SedeCompetenza = DCSede.SelectedValue
-        DCSede.Text = DCSede.SelectedItem.ToString
+        DCSede.Text = DCSede.GetItemText(DCSede.SelectedItem)
         Datainizio.Focus()
     End Sub
 

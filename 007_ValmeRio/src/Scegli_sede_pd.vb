@@ -10,7 +10,7 @@ Friend Class Scegli_sede_Pd
             Exit Sub
         End If
         C_SedeCompetenza = DCSede.SelectedValue
-        DCSede.Text = DCSede.SelectedItem.ToString
+        DCSede.Text = DCSede.GetItemText(DCSede.SelectedItem)
         DataInizio.Focus()
     End Sub
     Private Sub DCSede_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles DCSede.KeyPress

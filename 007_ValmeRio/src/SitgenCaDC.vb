@@ -132,7 +132,7 @@ Public Class SitgenCaDC
         If DCBItem1.SelectedValue Is Nothing Then Exit Sub
         ' The selected value is the IdConto column passed to CaricaCB.
         C_Conto = DCBItem1.SelectedValue
-        DCBItem1.Text = DCBItem1.SelectedItem.ToString
+        DCBItem1.Text = DCBItem1.GetItemText(DCBItem1.SelectedItem)
         Command8.Focus()
     End Sub
 

@@ -128,7 +128,7 @@ Public Class SitgenChiusure
 		' SelectedValue is Nothing when no list item was picked, and then C_Conto stays as it was.
 		If Not DCBItem1.SelectedValue Is Nothing Then
 			C_Conto = DCBItem1.SelectedValue
-			DCBItem1.Text = DCBItem1.SelectedItem.ToString()
+			DCBItem1.Text = DCBItem1.GetItemText(DCBItem1.SelectedItem)
 			Command8.Focus()
 		End If
 		

@@ -122,7 +122,7 @@ Public Class SitgenChiusureBil
     Private Sub DCBItem1_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DCBItem1.SelectionChangeCommitted
         If Not DCBItem1.SelectedValue Is Nothing Then
             C_Conto = DCBItem1.SelectedValue
-            DCBItem1.Text = DCBItem1.SelectedItem.ToString
+            DCBItem1.Text = DCBItem1.GetItemText(DCBItem1.SelectedItem)
             Command8.Focus()
         End If
     End Sub

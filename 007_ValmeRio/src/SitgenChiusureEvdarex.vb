@@ -116,7 +116,7 @@ Public Class SitgenChiusureEvdarex
         ' With nothing selected the previous account is kept.
         If DCBItem1.SelectedValue Is Nothing Then Exit Sub
         C_Conto = DCBItem1.SelectedValue
-        DCBItem1.Text = DCBItem1.SelectedItem.ToString
+        DCBItem1.Text = DCBItem1.GetItemText(DCBItem1.SelectedItem)
         Command8.Focus()
     End Sub
 

@@ -87,7 +87,7 @@ Public Class SitgenChiusureVellalor
     Private Sub DCBItem1_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DCBItem1.SelectionChangeCommitted
         If DCBItem1.SelectedValue Is Nothing Then Exit Sub
         C_Gruppo = DCBItem1.SelectedValue
-        DCBItem1.Text = DCBItem1.SelectedItem.ToString
+        DCBItem1.Text = DCBItem1.GetItemText(DCBItem1.SelectedItem)
         Command8.Focus()
     End Sub
 

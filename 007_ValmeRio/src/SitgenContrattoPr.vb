@@ -104,7 +104,7 @@ Partial Public Class SitgenContrattoPr
         If DCBItem1.SelectedValue Is Nothing Then Exit Sub
         ' SelectedValue is IdConto, the value member given to CaricaCB.
         C_Conto = DCBItem1.SelectedValue
-        DCBItem1.Text = DCBItem1.SelectedItem.ToString()
+        DCBItem1.Text = DCBItem1.GetItemText(DCBItem1.SelectedItem)
         Command8.Focus()
     End Sub
     Private Sub SitgenContrattoPr_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load

@@ -133,7 +133,7 @@ Public Class SitgenDC
         If DCBItem1.SelectedValue Is Nothing Then Exit Sub
         ' The value comes from the IdConto column set as ValueMember when the list was loaded.
         C_Conto = DCBItem1.SelectedValue
-        DCBItem1.Text = DCBItem1.SelectedItem.ToString
+        DCBItem1.Text = DCBItem1.GetItemText(DCBItem1.SelectedItem)
         Me.Command8.Focus()
     End Sub
     Private Sub SitgenDC_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load

@@ -113,7 +113,7 @@ Public Class SitgenPartner
         If DCBItem1.SelectedValue Is Nothing Then Exit Sub
 
         C_Conto = CType(DCBItem1.SelectedValue, Double)
-        DCBItem1.Text = DCBItem1.SelectedItem.ToString
+        DCBItem1.Text = DCBItem1.GetItemText(DCBItem1.SelectedItem)
         Call Command8.Focus()
 
     End Sub

@@ -116,7 +116,7 @@ Friend Class SpostaContiSpesoInHQ
 
         ' C_Sede holds the chosen IdSede; the move button and the grid totals both read it.
         C_Sede = Me.DataCombo1.SelectedValue
-        DataCombo1.Text = DataCombo1.SelectedItem.ToString()
+        DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem)
         Ridimensiona()
         Errore = False
         Command2.Focus()

@@ -158,7 +158,7 @@ Errore_Command1:
         If DataCombo1.SelectedValue Is Nothing Then Exit Sub
         ' C_Sede drives every query, the print call and the CoverList save.
         C_Sede = DataCombo1.SelectedValue
-        DataCombo1.Text = DataCombo1.SelectedItem.ToString
+        DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem)
         If IsNt(C_Sede) = True Then Exit Sub
         CaricaNumero()
         Text1.Focus()

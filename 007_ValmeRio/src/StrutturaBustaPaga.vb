@@ -66,14 +66,14 @@ Partial Friend Class StrutturaBustaPaga
     Private Sub DcCombo0_SelectionChangeCommitted(ByVal sender As Object, ByVal e As EventArgs) Handles DcCombo0.SelectionChangeCommitted
         If DcCombo0.SelectedValue Is Nothing Then Exit Sub
         C_Oneri = DcCombo0.SelectedValue
-        DcCombo0.Text = DcCombo0.SelectedItem.ToString
+        DcCombo0.Text = DcCombo0.GetItemText(DcCombo0.SelectedItem)
         DcCombo1.Focus()
     End Sub
 
     Private Sub DcCombo1_SelectionChangeCommitted(ByVal sender As Object, ByVal e As EventArgs) Handles DcCombo1.SelectionChangeCommitted
         If DcCombo1.SelectedValue Is Nothing Then Exit Sub
         C_Debito = DcCombo1.SelectedValue
-        DcCombo1.Text = DcCombo1.SelectedItem.ToString
+        DcCombo1.Text = DcCombo1.GetItemText(DcCombo1.SelectedItem)
         Command9.Focus()
     End Sub
 
@@ -397,7 +397,7 @@ Partial Friend Class StrutturaBustaPaga
     Private Sub DcStati_SelectionChangeCommitted(ByVal sender As Object, ByVal e As EventArgs) Handles DcStati.SelectionChangeCommitted
         If DcStati.SelectedValue Is Nothing Then Exit Sub
         C_Stato = DcStati.SelectedValue
-        DcStati.Text = DcStati.SelectedItem.ToString
+        DcStati.Text = DcStati.GetItemText(DcStati.SelectedItem)
         If C_Stato = 1 Then
         Else
             C_Tipoanagrafica = 7
@@ -524,7 +524,7 @@ Partial Friend Class StrutturaBustaPaga
     Private Sub DcTipoO_SelectionChangeCommitted(ByVal sender As Object, ByVal e As EventArgs) Handles DcTipoO.SelectionChangeCommitted
         If DcTipoO.SelectedValue Is Nothing Then Exit Sub
         C_TipoanagraficaO = DcTipoO.SelectedValue
-        DcTipoO.Text = DcTipoO.SelectedItem.ToString
+        DcTipoO.Text = DcTipoO.GetItemText(DcTipoO.SelectedItem)
         ' Shows a busy cursor while the grid reloads; it is restored once focus has moved.
         Me.Cursor = System.Windows.Forms.Cursors.AppStarting
         RidimensionaDouble()
@@ -629,7 +629,7 @@ Partial Friend Class StrutturaBustaPaga
     Private Sub DcTipoD_SelectionChangeCommitted(ByVal sender As Object, ByVal e As EventArgs) Handles DcTipoD.SelectionChangeCommitted
         If DcTipoD.SelectedValue Is Nothing Then Exit Sub
         C_TipoanagraficaD = DcTipoD.SelectedValue
-        DcTipoD.Text = DcTipoD.SelectedItem.ToString
+        DcTipoD.Text = DcTipoD.GetItemText(DcTipoD.SelectedItem)
         Me.Cursor = System.Windows.Forms.Cursors.AppStarting
         RidimensionaDouble()
         Titolo.Focus()
@@ -656,7 +656,7 @@ Partial Friend Class StrutturaBustaPaga
     Private Sub DcTipoAnagr_SelectionChangeCommitted(ByVal sender As Object, ByVal e As EventArgs) Handles DcTipoAnagr.SelectionChangeCommitted
         If DcTipoAnagr.SelectedValue Is Nothing Then Exit Sub
         C_Tipoanagrafica = DcTipoAnagr.SelectedValue
-        DcTipoAnagr.Text = DcTipoAnagr.SelectedItem.ToString
+        DcTipoAnagr.Text = DcTipoAnagr.GetItemText(DcTipoAnagr.SelectedItem)
 
         Me.Cursor = System.Windows.Forms.Cursors.AppStarting
 

@@ -184,7 +184,7 @@ Partial Friend Class TransfersAcquistoValuta
         End If
 
         C_ProgettoRendiconto = DcProgetto.SelectedValue
-        DcProgetto.Text = DcProgetto.SelectedItem.ToString
+        DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
 
         If Not IsNothing.IsNt(C_ProgettoRendiconto) And C_ProgettoRendiconto > 10000001 Then
             C_SedeC = Sede_progetto(C_ProgettoRendiconto)
@@ -316,7 +316,7 @@ Continua:
         End If
 
         C_ContoDebito = DCBanca1.SelectedValue
-        DCBanca1.Text = DCBanca1.SelectedItem.ToString
+        DCBanca1.Text = DCBanca1.GetItemText(DCBanca1.SelectedItem)
 
         Bankcharges.Focus()
     End Sub
@@ -372,7 +372,7 @@ Continua:
         End If
 
         C_SedeC = ComboSede.SelectedValue
-        ComboSede.Text = ComboSede.SelectedItem.ToString
+        ComboSede.Text = ComboSede.GetItemText(ComboSede.SelectedItem)
         ComboSede.Text = CaricaValore("elencosedi", "città", "idsede", C_SedeC)
 
         If IsNothing.IsNt(C_SedeAmm) And Not IsNothing.IsNt(C_SedeC) Then
@@ -422,7 +422,7 @@ Continua:
         End If
 
         C_SedeAmm = ComboSedeAmm.SelectedValue
-        ComboSedeAmm.Text = ComboSedeAmm.SelectedItem.ToString
+        ComboSedeAmm.Text = ComboSedeAmm.GetItemText(ComboSedeAmm.SelectedItem)
         AmountInEuro.Enabled = True
         AmountInEuro.ReadOnly = False
         AmountInEuro.Focus()
@@ -1224,7 +1224,7 @@ Continua1:
         End If
 
         C_ContoCredito = DcBanca2.SelectedValue
-        DcBanca2.Text = DcBanca2.SelectedItem.ToString
+        DcBanca2.Text = DcBanca2.GetItemText(DcBanca2.SelectedItem)
         Command1.Enabled = True
         Command1.Focus()
     End Sub
@@ -1242,7 +1242,7 @@ Continua1:
         End If
 
         C_ContoSpese = DcSpese.SelectedValue
-        DcSpese.Text = DcSpese.SelectedItem.ToString
+        DcSpese.Text = DcSpese.GetItemText(DcSpese.SelectedItem)
 
 
         If Not IsNothing.IsNt(C_ContoSpese) Then
@@ -1534,7 +1534,7 @@ L0:
         End If
 
         C_ValutaCredito = DataCombo2.SelectedValue
-        DataCombo2.Text = DataCombo2.SelectedItem.ToString
+        DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
         grossbirr.Focus()
     End Sub
 
@@ -1552,7 +1552,7 @@ L0:
         End If
 
         C_Contatto = DataCombo4.SelectedValue
-        DataCombo4.Text = DataCombo4.SelectedItem.ToString
+        DataCombo4.Text = DataCombo4.GetItemText(DataCombo4.SelectedItem)
 
 
         DataCombo2.Enabled = True

@@ -60,7 +60,7 @@ Partial Friend Class VisualizzaAcquisti
         If DataCombo1.SelectedValue Is Nothing = False Then
             C_Sede = 0
             C_Progetto = DataCombo1.SelectedValue
-            DataCombo1.Text = DataCombo1.SelectedItem.ToString
+            DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem)
             CaricaSede()
             DataCombo2.Focus()
         End If
@@ -96,7 +96,7 @@ Partial Friend Class VisualizzaAcquisti
         If DataCombo2.SelectedValue Is Nothing = False Then
             Id_Progetto = 0
             C_Sede = DataCombo2.SelectedValue
-            DataCombo2.Text = DataCombo2.SelectedItem.ToString
+            DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
             CaricaSedeAmm()
             DataSedeAmm.Focus()
         End If
@@ -117,7 +117,7 @@ Partial Friend Class VisualizzaAcquisti
     Private Sub DataCombo3_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles DataCombo3.SelectionChangeCommitted
         If DataCombo3.SelectedValue Is Nothing = False Then
             C_tipo = DataCombo3.SelectedValue
-            DataCombo3.Text = DataCombo3.SelectedItem.ToString
+            DataCombo3.Text = DataCombo3.GetItemText(DataCombo3.SelectedItem)
             DataInizio.Focus()
         End If
     End Sub
@@ -205,7 +205,7 @@ Partial Friend Class VisualizzaAcquisti
     Private Sub DataSedeAmm_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles DataSedeAmm.SelectionChangeCommitted
         If DataSedeAmm.SelectedValue Is Nothing = False Then
             C_SedeAmm = DataSedeAmm.SelectedValue
-            DataSedeAmm.Text = DataSedeAmm.SelectedItem.ToString
+            DataSedeAmm.Text = DataSedeAmm.GetItemText(DataSedeAmm.SelectedItem)
         End If
     End Sub
     Private Sub DataSedeAmm_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DataSedeAmm.Enter
@@ -538,7 +538,7 @@ Partial Friend Class VisualizzaAcquisti
         If DCContatto.SelectedValue Is Nothing = False Then
             On Error Resume Next
             C_Contatto = DCContatto.SelectedValue
-            DCContatto.Text = DCContatto.SelectedItem.ToString
+            DCContatto.Text = DCContatto.GetItemText(DCContatto.SelectedItem)
         End If
     End Sub
     ''' <summary>

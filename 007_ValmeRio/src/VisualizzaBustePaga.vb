@@ -583,7 +583,7 @@ errtab:
         ' Choosing a project clears the branch and reloads the branch list for that project.
         C_Sede = 0 ' resetto la sede
         C_Progetto = DataCombo1.SelectedValue
-        DataCombo1.Text = DataCombo1.SelectedItem.ToString
+        DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem)
 
         CaricaSede()
         DataCombo2.Focus()
@@ -633,7 +633,7 @@ errtab:
         Id_Progetto = 0
 
         C_Sede = DataCombo2.SelectedValue()
-        DataCombo2.Text = DataCombo2.SelectedItem.ToString
+        DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
 
         ' CaricaSedeAmm resets C_SedeAmm to 0, so choosing a branch also clears the
         ' administrative-office filter.
@@ -664,7 +664,7 @@ errtab:
         If DataCombo3.SelectedValue Is Nothing Then Exit Sub
         C_tipo = 0
         C_tipo = DataCombo3.SelectedValue
-        DataCombo3.Text = DataCombo3.SelectedItem.ToString
+        DataCombo3.Text = DataCombo3.GetItemText(DataCombo3.SelectedItem)
         DataCombo1.Focus()
     End Sub
 
@@ -753,7 +753,7 @@ errtab:
     Private Sub DataSedeAmm_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles DataSedeAmm.SelectionChangeCommitted
         If DataSedeAmm.SelectedValue Is Nothing Then Exit Sub
         C_SedeAmm = DataSedeAmm.SelectedValue
-        DataSedeAmm.Text = DataSedeAmm.SelectedItem.ToString
+        DataSedeAmm.Text = DataSedeAmm.GetItemText(DataSedeAmm.SelectedItem)
         If Not IsNt(C_SedeAmm) Then
 
         End If
@@ -928,7 +928,7 @@ errtab:
         On Error Resume Next
 
         C_Contatto = DCContatto.SelectedValue
-        DCContatto.Text = DCContatto.SelectedItem.ToString
+        DCContatto.Text = DCContatto.GetItemText(DCContatto.SelectedItem)
 
     End Sub
 

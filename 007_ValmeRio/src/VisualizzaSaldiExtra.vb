@@ -671,7 +671,7 @@ L0:
         End If
         ' The chosen project becomes the source for DataGrid1.
         Id_ProgettoImport = DcProgetto.SelectedValue
-        DcProgetto.Text = DcProgetto.SelectedItem.ToString
+        DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
         Ridimensiona()
     End Sub
     Private Sub DcProgetto_Enter(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles DcProgetto.Enter

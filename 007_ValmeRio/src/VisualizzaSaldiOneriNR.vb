@@ -115,7 +115,7 @@ Friend Class VisualizzaSaldiOneriNR
             ' Id_conto is not declared in this form. The double-click handler and the load step
             ' also write it.
             Id_conto = DataBItem.SelectedValue
-            DataBItem.Text = DataBItem.SelectedItem.ToString
+            DataBItem.Text = DataBItem.GetItemText(DataBItem.SelectedItem)
             If Check1.CheckState = System.Windows.Forms.CheckState.Checked Then
                 RidimensionaCheck()
             Else
@@ -299,7 +299,7 @@ Friend Class VisualizzaSaldiOneriNR
             ' The displayed text is then replaced by the project's short title looked up by id.
             C_Progetto = DcProgettoL.SelectedValue
 
-            DcProgettoL.Text = CStr(DcProgettoL.SelectedItem.ToString)
+            DcProgettoL.Text = CStr(DcProgettoL.GetItemText(DcProgettoL.SelectedItem))
 
             If Not IsNt(C_Progetto) Then
 

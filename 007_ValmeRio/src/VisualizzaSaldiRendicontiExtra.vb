@@ -28,7 +28,7 @@ Friend Class VisualizzaSaldiRendicontiExtra
             ' SelectionChangeCommitted fires only on a user choice, so setting Text here does not
             ' trigger a second reload.
             Id_Progetto = DcProgetto.SelectedValue
-            DcProgetto.Text = DcProgetto.SelectedItem.ToString
+            DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
             Ridimensiona()
         End If
     End Sub

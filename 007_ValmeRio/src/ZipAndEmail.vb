@@ -211,7 +211,7 @@ Err_Handler:
         ' The selected value is stored in a Double through late binding, which Option Strict Off
         ' allows.
         C_Sede = DataCombo3.SelectedValue
-        DataCombo3.Text = DataCombo3.SelectedItem.ToString
+        DataCombo3.Text = DataCombo3.GetItemText(DataCombo3.SelectedItem)
         Command2.Focus()
     End Sub
 

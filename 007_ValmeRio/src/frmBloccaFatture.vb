@@ -27,7 +27,7 @@ Friend Class FrmBloccaFatture
 		' tipo = 1 selects the customer tables (ClientiCrediti/ClientiIncassi); any other value
 		' selects the supplier tables.
 		tipo = CDbl(DataCombo1.SelectedValue)
-		DataCombo1.Text = DataCombo1.SelectedItem.ToString
+		DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem)
 
 		Ridimensiona()
 		Cursor = Cursors.Default

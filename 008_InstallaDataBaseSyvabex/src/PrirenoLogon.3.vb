@@ -282,7 +282,7 @@ ErrorHandlerserv:
         ' SelectedValue is the ID column bound by caricacbt. For example, picking "Server Locale"
         ' gives 2.
         C_server = CDbl(DcServer.SelectedValue)
-        DcServer.Text = DcServer.SelectedItem.ToString
+        DcServer.Text = DcServer.GetItemText(DcServer.SelectedItem)
         If Not IsNt(C_server) Then
         Else
             C_server = 1
