@@ -893,9 +893,9 @@ Partial Friend Class Avvia_Bilanci
             sql = sql + vbCrLf + "  ) "
         End If
         If IsNt(C_Donor) = False Then
-            sql = sql + vbCrLf + "  and ("
+            sql = sql + vbCrLf + "  and (EXISTS (SELECT id FROM progetti PR inner join finanziatore F on PR.idFinanziatore = F.idFinanziatore WHERE PR.id = P.idprogettorendiconto and"
             sql = sql + vbCrLf + "        F.finanziatore like '" & Replace(C_Donor, "'", "''") & "'"
-            sql = sql + vbCrLf + "   )  "
+            sql = sql + vbCrLf + "   ))  "
         End If
         sql = sql + vbCrLf + ") "
 

@@ -84,6 +84,26 @@ Public MustInherit Class Contabilita
         Return Azienda.ModaliChiuse(Sub() CType(b, Button).PerformClick())
     End Function
 
+    ''' <summary>Runs a job whose workbook the Save dialog writes, pressed as the user presses it, in
+    ''' a folder of the test's own; returns that folder.</summary>
+    Protected Function Salvando(lavoro As Action) As String
+        Dim cartella = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), Ditta.Db & "x")).FullName
+        CType(Azienda.Campo("GestisciExcel", "CommonDialog1"), FileDialog).InitialDirectory = cartella
+        Dim salva As New Timer With {.Interval = 1000}
+        AddHandler salva.Tick, Sub()
+                                   For Each d As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                       If d.Modal AndAlso d.AcceptButton IsNot Nothing AndAlso d.GetType().Name <> "MessageBoxForm" Then d.AcceptButton.PerformClick()
+                                   Next
+                               End Sub
+        salva.Start()
+        Try
+            lavoro()
+        Finally
+            salva.Dispose()
+        End Try
+        Return cartella
+    End Function
+
     ''' <summary>Opens a form as its hub does and returns it.</summary>
     Protected Shared Function Apri(nome As String) As Form
         Azienda.ModaliChiuse(Sub() Azienda.Chiama("TreatForms", "LoadForm", nome, True))

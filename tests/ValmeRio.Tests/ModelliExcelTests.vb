@@ -11,26 +11,6 @@ Public Class ModelliExcelTests
         MyBase.New(ditta)
     End Sub
 
-    ''' <summary>Runs a job whose workbook the Save dialog writes, pressed as the user presses it, in
-    ''' a folder of the test's own; returns that folder.</summary>
-    Private Function Salvando(lavoro As Action) As String
-        Dim cartella = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), Ditta.Db & "x")).FullName
-        CType(Azienda.Campo("GestisciExcel", "CommonDialog1"), FileDialog).InitialDirectory = cartella
-        Dim salva As New Timer With {.Interval = 1000}
-        AddHandler salva.Tick, Sub()
-                                   For Each d As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                       If d.Modal AndAlso d.AcceptButton IsNot Nothing AndAlso d.GetType().Name <> "MessageBoxForm" Then d.AcceptButton.PerformClick()
-                                   Next
-                               End Sub
-        salva.Start()
-        Try
-            lavoro()
-        Finally
-            salva.Dispose()
-        End Try
-        Return cartella
-    End Function
-
     ''' <summary>The trial balance by account with its counterparts (Avvia_Bilanci, Button1) on a
     ''' service of 500 paid from the bank: the CAccount sheet holds each account group's balance, the
     ''' TBalance sheet the project's costs, in the workbook saved as ListByAccount_CAcc_.</summary>
