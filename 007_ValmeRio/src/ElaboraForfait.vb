@@ -357,7 +357,8 @@ EventExitSub:
     Private Sub Command2_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command2.Click
         If IsNt(C_Progetto) Or IsNt(DataFine.Text) Then Exit Sub
         Memorizza_notaDebito()
-        Command24_Click(Command24, New System.EventArgs())
+        Ricalcola()
+        Ridimensiona()
     End Sub
     Private Sub Memorizza_notaDebito()
         ' Needs a project and both period dates; without them nothing is read or written.
@@ -736,8 +737,7 @@ EventExitSub:
         cn.Execute("delete from NoteDiDebito" & NomePc)
 
         ' Notes written by Memorizza_notaDebito have IDNota 0 and leave DataNotaDebito unset, so
-        ' they match this filter. That includes a note stored by Command2_Click just before it
-        ' calls this handler. Ricalcola has the same steps without this delete.
+        ' they match this filter. Ricalcola has the same steps without this delete.
         sql = "DELETE FROM notedidebito"
         sql = sql & vbCrLf & " WHERE  DataNotaDebito IS NULL"
         sql = sql & vbCrLf & " AND IDNota =0"

@@ -36,4 +36,27 @@ Public Class SvisteBilanciForfaitTests
             Assert.Equal(700.0, foglio.Cell("I5").GetDouble())
         End Using
     End Sub
+
+    ''' <summary>Managing Forfait: after the summary (Command24), "Project selected" (Command2) for a
+    ''' project with a 10% forfait account on 1000 spent stores a pending debit note of 100 on that
+    ''' account, which stays in NoteDiDebito.</summary>
+    <Fact>
+    Public Sub LaNotaDiDebitoDelProgettoSceltoRestaMemorizzata()
+        Azienda.Sql(Ditta.Db, "insert into progetti (ID, TitoloBreve, IdSede, Chiuso, IdValutaReport, IdDateStart) values (10000003, @p0, 2, 0, 1001, @p1)", "Scuole Kenya", New Date(2024, 1, 1))
+        For Each conto In {New Object() {320, "Materiale didattico"}, New Object() {330, "Spese generali"}, New Object() {340, "Recupero spese"}}
+            Azienda.Sql(Ditta.Db, "insert into conti (IdConto, NomeConto, ContoReport, IdChiave, IdProgetto, IdGruppoCoge, idgruppi, IdMastro, IDTipoConto) values (@p0, @p1, @p2, @p2, 10000003, 52, 'D.07', 2, 1)", conto(0), conto(1), "D.07.9" & CStr(conto(0)))
+        Next
+        Azienda.Sql(Ditta.Db, "insert into TabellaContiUtiliTransfersHq (id, IDConto, Description) values (20, 340, @p0)", "Recupero spese")
+        Azienda.Sql(Ditta.Db, "insert into ContiForfait (IDconto, QuotaForfait, QuotaFissa) values (330, 10, 0)")
+        Azienda.Sql(Ditta.Db, "insert into partitadoppia (NumeroTransazione, IdSede, DataTransazione, DataReport, IdConto, IdGruppo, IdProgetto, IdProgettoRendiconto, IdValuta, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi, Description, IdSedeCompetenza, IdSedeAmm) values (980, 1, @p0, @p0, 320, 52, 10000003, 10000003, 1001, 1000, 0, 1000, 0, @p1, 2, 2)", New Date(2024, 3, 1), "Quaderni")
+        Dim f = Apri("ElaboraForfait")
+        Controllo(f, "DataInizio").Text = "01/01/2024"
+        Controllo(f, "DataFine").Text = "31/12/2024"
+        Clic(f, "Command24")
+        Scegli(f, "DataCombo3", 10000003)
+        Dim messaggi = Clic(f, "Command2")
+        Assert.Empty(messaggi)
+        Dim note = Azienda.Sql(Ditta.Db, "select idconto, eurodepositi from notedidebito where IdNumeroTransazioneRegistrato = 0")
+        Assert.Equal({"330:100"}, note.Rows.Cast(Of DataRow).Select(Function(r) CInt(r(0)) & ":" & CDec(r(1)).ToString("0")))
+    End Sub
 End Class
