@@ -419,7 +419,7 @@ L0:     Err.Clear()
 
         End If
         rrcd30.Close()
-
+        Exit Function
 Errori:
         Select Case Err.Number
             Case 0
@@ -469,7 +469,7 @@ L0:     Err.Clear()
         End If
         rrcd30.Update()
         rrcd30.Close()
-
+        Exit Sub
 Errori:
         Select Case Err.Number
             Case 0

@@ -1,3 +1,4 @@
+Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
@@ -58,5 +59,30 @@ Public Class SvisteBilanciForfaitTests
         Assert.Empty(messaggi)
         Dim note = Azienda.Sql(Ditta.Db, "select idconto, eurodepositi from notedidebito where IdNumeroTransazioneRegistrato = 0")
         Assert.Equal({"330:100"}, note.Rows.Cast(Of DataRow).Select(Function(r) CInt(r(0)) & ":" & CDec(r(1)).ToString("0")))
+    End Sub
+
+    ''' <summary>Managing Forfait > issue the debit notes (NoteDebitoTutte, Command2) on a pending note,
+    ''' the year having no note yet: the note gets number 1 and its two postings, the year's counter
+    ''' stands at 1, and only the two questions (save? print?) are asked.</summary>
+    <Fact>
+    Public Sub LaPrimaNotaDiDebitoDellAnnoVieneEmessa()
+        For Each conto In {New Object() {350, "Spese generali", 10000002}, New Object() {360, "Recupero spese", 10000001}}
+            Azienda.Sql(Ditta.Db, "insert into conti (IdConto, NomeConto, ContoReport, IdChiave, IdProgetto, IdGruppoCoge, idgruppi, IdMastro, IDTipoConto) values (@p0, @p1, @p2, @p2, @p3, 52, 'D.07', 2, 1)", conto(0), conto(1), "D.07.8" & CStr(conto(0)), conto(2))
+        Next
+        Azienda.Sql(Ditta.Db, "insert into NoteDiDebito (IDNota, IDConto, IDContoCp, DataTransazione, EuroDepositi, Descrizione, Seleziona, IdNumeroTransazioneRegistrato, idValuta, idgruppo, idgruppoCp, idProgetto, idProgettoCp) values (0, 350, 360, @p0, 80, @p1, 1, 0, 1001, 52, 52, 10000002, 10000001)", New Date(2025, 6, 30), "Addebito a progetto quote forfettarie")
+        ' The year's counter as ControllaDataNotaDebito makes it: no note issued yet, no date.
+        Azienda.Sql(Ditta.Db, "insert into contatoreND (Anno, Contatore, Descrizione) values (2025, 0, @p0)", "Note di Debito")
+        Dim f = Apri("NoteDebitoTutte")
+        Controllo(f, "DataInizio").Text = "01/01/2025"
+        Controllo(f, "DataFine").Text = "30/06/2025"
+        Dim emissione = Controllo(f, "DataEmissione")
+        emissione.Text = "15/07/2025"
+        Azienda.Evento(emissione, "OnKeyPress", New KeyPressEventArgs(ChrW(13)))
+        Dim messaggi = Clic(f, "Command2")
+        Assert.Equal(CStr(Azienda.Chiama("ModuleTraduzioni", "S_Salvo")), messaggi.First())
+        Assert.Equal(2, messaggi.Count)
+        Assert.Equal(1, CInt(Azienda.Sql(Ditta.Db, "select IDNota from NoteDiDebito where IDConto = 350").Rows(0)(0)))
+        Assert.Equal(1, CInt(Azienda.Sql(Ditta.Db, "select Contatore from contatoreND where Anno = 2025").Rows(0)(0)))
+        Assert.Equal("350:80-0 360:0-80", Movimenti(Azienda.Sql(Ditta.Db, "select numerotransazione from partitadoppia where idconto = 350").Rows(0)(0)))
     End Sub
 End Class
