@@ -96,7 +96,7 @@ Partial Module Per_excel
             ' Spent is debits minus credits, e.g. Dare 500 and Avere 100 give 400.
             TblInput += " (SELECT  Sum(DareRendiconto-Avererendiconto) AS BudgetRealizzato"
             TblInput += " FROM partitadoppia "
-            TblInput += " where partitadoppia.IDConto = " & Nome_tabella & ".IDConto  )  "
+            TblInput += " where partitadoppia.IDConto = Conti.IDConto  )  "
             TblInput += " FROM Conti "
             TblInput += " WHERE IdProgetto = 10000001 or idprogetto =" & C_Progetto
             TblInput += " ORDER BY  conti.ContoReport"

@@ -85,4 +85,21 @@ Public Class SvisteBilanciForfaitTests
         Assert.Equal(1, CInt(Azienda.Sql(Ditta.Db, "select Contatore from contatoreND where Anno = 2025").Rows(0)(0)))
         Assert.Equal("350:80-0 360:0-80", Movimenti(Azienda.Sql(Ditta.Db, "select numerotransazione from partitadoppia where idconto = 350").Rows(0)(0)))
     End Sub
+
+    ''' <summary>Utilities > project's accounting to Excel (PreparaFilesExcel, CmdExp): the BudgetItems
+    ''' sheet lists the project's budget lines with their revised budget and what was spent.</summary>
+    <Fact>
+    Public Sub LaContabilitaDelProgettoInExcelHaBudgetESpeso()
+        Azienda.Sql(Ditta.Db, "update progetti set Description = @p0 where ID = 10000002", "Kenya")
+        Azienda.Sql(Ditta.Db, "insert into conti (IdConto, NomeConto, ContoReport, IdChiave, IdProgetto, IdGruppoCoge, idgruppi, IdMastro, IDTipoConto, FirstBudget, Revisions) values (370, @p0, 'L01.7', 'L01.7', 10000002, 52, 'D.07', 4, 1, 500, 100)", "Pompe")
+        Azienda.Sql(Ditta.Db, "insert into partitadoppia (NumeroTransazione, IdSede, DataTransazione, DataReport, IdConto, IdGruppo, IdProgetto, IdProgettoRendiconto, IdValuta, EuroDepositi, EuroPrelievi, DareRendiconto, AvereRendiconto, Description, IdSedeCompetenza, IdSedeAmm) values (990, 1, @p0, @p0, 370, 52, 10000002, 10000002, 1001, 120, 0, 120, 0, @p1, 2, 2)", New Date(2024, 2, 5), "Pompa")
+        Dim f = Apri("PreparaFilesExcel")
+        Scegli(f, "DcProgetto", 10000002)
+        Controllo(f, "TxtTesto").Text = "ContabilitaKenya"
+        Dim cartella = Salvando(Sub() Clic(f, "CmdExp"))
+        Using libro As New ClosedXML.Excel.XLWorkbook(IO.Path.Combine(cartella, "ContabilitaKenya.xlsx"))
+            Dim pompe = libro.Worksheet("BudgetItems").Column(1).CellsUsed().Single(Function(c) c.GetString() = "L01.7")
+            Assert.Equal({"Pompe", "600", "120"}, {pompe.CellRight(1).GetString(), pompe.CellRight(2).GetString(), pompe.CellRight(3).GetString()})
+        End Using
+    End Sub
 End Class
