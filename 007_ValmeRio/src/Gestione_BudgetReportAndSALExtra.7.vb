@@ -253,7 +253,7 @@ Partial Friend Class Gestione_BudgetReportAndSALExtra
 
             SQL = vbCrLf & SQL & " and "
 
-
+            SQL = SQL & " (P.Loco =1)"
             SQL = SQL & vbCrLf & " and (NOT EXISTS"
             SQL = SQL & vbCrLf & " (SELECT idconto FROM  Partitadoppiaextra AS B  "
             SQL = SQL & vbCrLf & "  WHERE"

@@ -102,4 +102,27 @@ Public Class SvisteBilanciForfaitTests
             Assert.Equal({"Pompe", "600", "120"}, {pompe.CellRight(1).GetString(), pompe.CellRight(2).GetString(), pompe.CellRight(3).GetString()})
         End Using
     End Sub
+
+    ''' <summary>Budgets > SAL report (ComBudget11), F6 on the local spending (SpesoLoco): the
+    ''' movements form MovimentiSAL lists the project's local spending by budget line, asking only
+    ''' whether to compute the balance.</summary>
+    <Fact>
+    Public Sub IlDettaglioDelloSpesoLocoDelSalElencaLeSpese()
+        Azienda.Sql(Ditta.Db, "insert into progetti (ID, TitoloBreve, IdSede, Chiuso, IdValutaReport, Description, IdDateStart) values (10000004, @p0, 2, 0, 1001, @p1, @p2)", "Orti Kenya", "Orti", New Date(2024, 1, 1))
+        Azienda.Chiama("funzioniSynchroTabelleStandard", "CreaTabellaBudget", "Orti")
+        Azienda.Sql(Ditta.Db, "insert into conti (IdConto, NomeConto, ContoReport, IdChiave, IdProgetto, IdGruppoCoge, idgruppi, IdMastro, IDTipoConto) values (380, @p0, 'L02.1', 'L02.1', 10000004, 52, 'D.07', 4, 1)", "Sementi")
+        For Each tabella In {"partitadoppia", "partitadoppiaextra"}
+            Azienda.Sql(Ditta.Db, "insert into " & tabella & " (NumeroTransazione, IdSede, DataTransazione, DataReport, IdConto, IdGruppo, IdProgetto, IdProgettoRendiconto, IdProgettoAdmin, IdValuta, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi, DareRendiconto, AvereRendiconto, Description, IdSedeCompetenza, IdSedeAmm) values (995, 1, @p0, @p0, 380, 52, 10000004, 10000004, 10000004, 1001, 150, 0, 150, 0, 150, 0, @p1, 2, 2)", New Date(2024, 2, 5), "Sementi")
+        Next
+        Dim menu = Apri("avvio_budget")
+        Scegli(menu, "DcProg1", 10000004)
+        Clic(menu, "ComBudget11")
+        Dim sal = Azienda.Maschera("Gestione_BudgetReportAndSALExtra")
+        Controllo(sal, "DataInizio").Text = "01/01/2024"
+        Controllo(sal, "DataFine").Text = "31/12/2024"
+        Dim messaggi = Azienda.ModaliChiuse(Sub() Azienda.Evento(Controllo(sal, "SpesoLoco"), "OnKeyUp", New KeyEventArgs(Keys.F6)))
+        Assert.Equal({CStr(Azienda.Chiama("ModuleTraduzioni", "S_AskBalances"))}, messaggi)
+        Dim righe = CType(Controllo(Azienda.Maschera("MovimentiSAL"), "DataGrid2"), DataGridView).Rows.Cast(Of DataGridViewRow)
+        Assert.Equal({"Orti Kenya;L02.1;Sementi;150"}, righe.Select(Function(r) String.Join(";", r.Cells.Cast(Of DataGridViewCell).Select(Function(c) String.Format("{0:0.##}", c.Value)))))
+    End Sub
 End Class
