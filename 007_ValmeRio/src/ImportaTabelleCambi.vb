@@ -388,7 +388,7 @@ Chiudi:
                 valoreCampo = st
                 st = Controlla_Likestringa(st)
                 var = F_Valuta(st)
-                If IsNt(c) = False Then
+                If IsNt(var) = False Then
                     ' There is no trailing "%" here, so the currency text must match the whole
                     ' value.
                     EseguiConParametro("update CambiFissi" & NomePc & " set IdValuta = " & var & " where Valuta like ?", ModelloLike(valoreCampo))
@@ -406,7 +406,7 @@ Chiudi:
                 valoreCampo = st
                 st = Controlla_Likestringa(st)
                 var = F_Valuta(st)
-                If IsNt(c) = False Then
+                If IsNt(var) = False Then
                     EseguiConParametro("update CambiFissi" & NomePc & " set IdValutaReport = " & var & " where ValutaReport like ?", ModelloLike(valoreCampo))
                 End If
                 .MoveNext()

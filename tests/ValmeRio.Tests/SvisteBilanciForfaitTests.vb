@@ -125,4 +125,30 @@ Public Class SvisteBilanciForfaitTests
         Dim righe = CType(Controllo(Azienda.Maschera("MovimentiSAL"), "DataGrid2"), DataGridView).Rows.Cast(Of DataGridViewRow)
         Assert.Equal({"Orti Kenya;L02.1;Sementi;150"}, righe.Select(Function(r) String.Join(";", r.Cells.Cast(Of DataGridViewCell).Select(Function(c) String.Format("{0:0.##}", c.Value)))))
     End Sub
+
+    ''' <summary>Currencies > fixed rates from a workbook (Avvio_Cambi, Button4): a row naming a
+    ''' project the company hasn't is left out, the Kenya project's rate is stored.</summary>
+    <Fact>
+    Public Sub ICambiFissiDelFoglioSalvanoIProgettiNoti()
+        Dim cartella = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), Ditta.Db & "c")).FullName
+        Dim foglio = IO.Path.Combine(cartella, "CambiFissi.xlsx")
+        Using libro As New ClosedXML.Excel.XLWorkbook()
+            Dim s = libro.AddWorksheet("Cambi")
+            s.Cell("A1").Value = "Progetto"
+            For Each riga In {New Object() {2, "Pozzi Kenya", 130}, New Object() {3, "Zanzibar", 140}}
+                s.Cell(CInt(riga(0)), 1).Value = CStr(riga(1))
+                s.Cell(CInt(riga(0)), 2).Value = "Euro"
+                s.Cell(CInt(riga(0)), 3).Value = "KES"
+                s.Cell(CInt(riga(0)), 5).Value = New Date(2024, 1, 1)
+                s.Cell(CInt(riga(0)), 6).Value = New Date(2024, 12, 31)
+                s.Cell(CInt(riga(0)), 7).Value = CInt(riga(2))
+            Next
+            libro.SaveAs(foglio)
+        End Using
+        Dim f = Apri("Avvio_Cambi")
+        CType(f.GetType().GetProperty("OpenFileDialog1", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), FileDialog).FileName = foglio
+        Salvando(Sub() Clic(f, "Button4"))
+        Dim t = Azienda.Sql(Ditta.Db, "select IdProgetto, IdValuta, IdValutaReport, Tasso from CambiFissi")
+        Assert.Equal({"10000002:1002:1001:130"}, t.Rows.Cast(Of DataRow).Select(Function(r) String.Format("{0}:{1}:{2}:{3:0}", r.ItemArray)))
+    End Sub
 End Class
