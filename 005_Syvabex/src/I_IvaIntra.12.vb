@@ -242,7 +242,7 @@ Partial Friend Class I_IvaIntra
         ' Single quotes are doubled so a currency code containing one still forms a valid SQL
         ' literal.
         sql &= vbCrLf & " isoValuta = '" & Replace(DataCombo3.Text, "'", "''")
-        sql &= vbCrLf & "' )"
+        sql &= "' )"
         sql &= vbCrLf & " ORDER BY Inizio desc"
 
         Dim Importo As Decimal

@@ -224,7 +224,7 @@ Partial Friend Class I_Iva
         ' Single quotes are doubled so the currency code stays inside the SQL literal.
         sql = sql & vbCrLf & " isoValuta = " & "'" & Replace(DataCombo3.Text, "'", "''")
 
-        sql = sql & vbCrLf & "' )"
+        sql = sql & "' )"
         sql = sql & vbCrLf & " ORDER BY Inizio desc"
 
         'legge il tasso di cambio

@@ -144,7 +144,7 @@ Partial Friend Class CespitiCorrezione
         sql = sql & vbCrLf & ") AND "
         ' Single quotes in the currency code are doubled so the text stays inside the SQL literal.
         sql = sql & vbCrLf & " (" & vbCrLf & " isoValuta = '" & Replace(DCValute.Text, "'", "''")
-        sql = sql & vbCrLf & "' )"
+        sql = sql & "' )"
         ' Only the first row is read, so when periods overlap, the one with the latest start date
         ' wins.
         sql = sql & vbCrLf & " ORDER BY Inizio desc"

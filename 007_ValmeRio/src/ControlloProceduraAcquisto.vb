@@ -1044,7 +1044,7 @@ Partial Friend Class ControlloProceduraAcquisto
 		' The currency combo text is matched against isoValuta, so Valute descriptions must equal
 		' the codes used in the rate tables.
 		sql &= vbCrLf & " isoValuta = '" & Replace(DCValute.Text, "'", "''")
-		sql &= vbCrLf & "' )"
+		sql &= "' )"
 		' When periods overlap, the one starting latest is read first and used.
 		sql &= vbCrLf & " ORDER BY Inizio desc"
 

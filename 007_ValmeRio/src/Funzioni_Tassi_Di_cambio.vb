@@ -519,7 +519,7 @@ errori:
                 Ssql = Ssql & vbCrLf & ") AND "
                 Ssql = Ssql & vbCrLf & " ("
                 Ssql = Ssql & vbCrLf & " isoValuta like '" & Replace(IsoValuta, "'", "''")
-                Ssql = Ssql & vbCrLf & "' )"
+                Ssql = Ssql & "' )"
                 Ssql = Ssql & vbCrLf & " order by inizio desc"
                 Rs.Open(Ssql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
                 If (Rs.EOF Or Rs.BOF) Then
@@ -800,7 +800,7 @@ errori:
             Ssql = Ssql & vbCrLf & " and  "
             Ssql = Ssql & vbCrLf & " ("
             Ssql = Ssql & vbCrLf & " isoValuta like '" & Replace(IsoValuta, "'", "''")
-            Ssql = Ssql & vbCrLf & "' )"
+            Ssql = Ssql & "' ))"
             Ssql = Ssql & vbCrLf & " order by inizio desc"
 
             recordset_tassi.Open(Ssql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
@@ -892,7 +892,7 @@ errori:
             sql = sql & vbCrLf & ") AND "
             sql = sql & vbCrLf & " ("
             sql = sql & vbCrLf & " isoValuta like '" & Replace(Trim(IsoValuta), "'", "''")
-            sql = sql & vbCrLf & "' )"
+            sql = sql & "' )"
 
             Dim Rs As Recordset = New Recordset
             On Error GoTo errori

@@ -57,7 +57,7 @@ Partial Class GestioneAcquisti_14
         sql = sql & vbCrLf & "("
         ' Single quotes are doubled so the currency code stays a valid SQL string literal.
         sql = sql & vbCrLf & "isoValuta like  '" & Replace(Me.DataCombo4.Text, "'", "''")
-        sql = sql & vbCrLf & "' )"
+        sql = sql & "' )"
         ' If several periods contain the date, the one with the latest Inizio comes first and is
         ' the only row read.
         sql = sql & vbCrLf & " ORDER BY Inizio desc"

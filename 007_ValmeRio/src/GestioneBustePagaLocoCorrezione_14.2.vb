@@ -434,7 +434,7 @@ Partial Friend Class GestioneBustePagaLocoCorrezione_14
 		' Quotes are doubled so the currency text can't close the literal. Because of LIKE,
 		' wildcard characters in it still act as patterns.
 		sql = sql & vbCrLf & "isovaluta like  '" & Replace(DataCombo4.Text, "'", "''")
-		sql = sql & vbCrLf & "' )"
+		sql = sql & "' )"
 		rrcd30.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 		Dim Tasso As Decimal
 		' From here on errors are skipped, so the recordset is still closed and the function

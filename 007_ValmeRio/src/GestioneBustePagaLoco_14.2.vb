@@ -64,7 +64,7 @@ Partial Friend Class GestioneBustePagaLoco_14
         sql = sql & vbCrLf & " ("
         ' Apostrophes are doubled to keep the currency text inside the SQL string literal.
         sql = sql & vbCrLf & " isoValuta like  '" & Replace(Me.DcValuta.Text, "'", "''")
-        sql = sql & vbCrLf & "' )"
+        sql = sql & "' )"
 
         ' Latest start date first, so where validity periods overlap, the row read is the most
         ' recently started one that covers the report date.

@@ -984,7 +984,7 @@ chiudi:
         ' The match is on the currency combo's displayed text, not on C_Valuta_2. Single quotes
         ' are doubled so the text stays inside the SQL literal.
         sql = sql & vbCrLf & " isoValuta like '" & Replace(DataCombo3.Text, "'", "''")
-        sql = sql & vbCrLf & "' )"
+        sql = sql & "' )"
 
         ' When several periods overlap, the one that starts latest is read first and is the one
         ' used.

@@ -250,7 +250,7 @@ Partial Friend Class I_PD
         ' Quotes are doubled so the currency code cannot close the literal. LIKE still treats %
         ' and _ in the text as wildcards.
         TblInput = TblInput & vbCrLf & " isoValuta like  '" & Replace(BPLDcValuta.Text, "'", "''")
-        TblInput = TblInput & vbCrLf & "' )"
+        TblInput = TblInput & "' )"
         ' When periods overlap, the first row read is the one that starts latest.
         TblInput = TblInput & vbCrLf & " ORDER BY Inizio desc"
         rrcd30.Open(TblInput, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)

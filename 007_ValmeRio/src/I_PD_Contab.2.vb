@@ -163,7 +163,7 @@ adderr:
 
         sql = sql + vbCrLf + " ("
         sql = sql & vbCrLf & " isoValuta like '" & Replace(I_PD.AEDataCombo3.Text, "'", "''")
-        sql = sql + vbCrLf + "' )"
+        sql = sql + "' )"
         sql = sql + vbCrLf + " ORDER BY Inizio desc"
         rrcd30.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 

@@ -166,7 +166,7 @@ Uscita:
         sql &= vbCrLf & " ("
         ' Single quotes are doubled so the currency code cannot break the string literal.
         sql &= vbCrLf & " isoValuta = '" & Replace(I_PD.Inc_DCValuta.Text, "'", "''")
-        sql &= vbCrLf & "' )"
+        sql &= "' )"
         sql &= vbCrLf & " ORDER BY Inizio desc"
         Dim Tasso As Decimal
         rrcd30.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)

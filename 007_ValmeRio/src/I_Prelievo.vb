@@ -855,7 +855,7 @@ EventArgs:
             ' descrizione column. A rate is found only when that text equals the code stored in
             ' the rate table.
             sql = sql & vbCrLf & " isoValuta = '" & Replace(DcValute.Text, "'", "''")
-            sql = sql & vbCrLf & "' )"
+            sql = sql & "' )"
 
             sql = sql & vbCrLf & " ORDER BY Inizio desc"
 

@@ -228,7 +228,7 @@ Errore_Form_record:
         ' Single quotes in the currency code are doubled so the code stays inside the SQL string
         ' literal.
         sql = sql & vbCrLf & " isovaluta = '" & Replace(DataCombo4.Text, "'", "''")
-        sql = sql & vbCrLf & "' )"
+        sql = sql & "' )"
 
         rrcd30.Open(sql, cn, 1, 2)
         On Error Resume Next

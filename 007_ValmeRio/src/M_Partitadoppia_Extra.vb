@@ -65,7 +65,7 @@ Partial Friend Class M_Partitadoppia_Extra
         sql &= vbCrLf & " ("
         ' Quotes in the currency text are doubled so the literal stays inside the SQL string.
         sql = sql & vbCrLf & " isoValuta = '" & Replace(DCValute.Text, "'", "''")
-        sql &= vbCrLf & "' )"
+        sql &= "' )"
         ' Periods include both boundary dates. When periods overlap, the one that started latest
         ' comes first, and it is the only row read.
         sql &= vbCrLf & " ORDER BY Inizio desc"

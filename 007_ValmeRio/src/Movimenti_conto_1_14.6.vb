@@ -71,7 +71,7 @@ Partial Friend Class Movimenti_conto_1_14
             sql = sql & vbCrLf & " and "
             sql = sql & vbCrLf & "( P.badge like '"
             sql = sql & C_Badge
-            sql = sql & vbCrLf & "' ) "
+            sql = sql & "' ) "
 
         End If
 
@@ -169,7 +169,7 @@ Partial Friend Class Movimenti_conto_1_14
                 sql = sql & vbCrLf & " and "
                 sql = sql & vbCrLf & " ( p.badge = '"
                 sql = sql & Replace(P_Badge, "'", "''")
-                sql = sql & vbCrLf & "' "
+                sql = sql & "' "
                 sql = sql & vbCrLf & ") "
             End If
             'fine

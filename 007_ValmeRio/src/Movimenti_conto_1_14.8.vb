@@ -65,7 +65,7 @@ Partial Friend Class Movimenti_conto_1_14
         If Not IsNt(C_Badge) Then
             sql += vbCrLf & " and "
             sql += vbCrLf & "( P.badge like '" & C_Badge
-            sql += vbCrLf & "' ) "
+            sql += "' ) "
         End If
 
         '#03<CompetenzaGlobal>

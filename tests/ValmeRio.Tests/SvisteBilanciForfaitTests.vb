@@ -151,4 +151,19 @@ Public Class SvisteBilanciForfaitTests
         Dim t = Azienda.Sql(Ditta.Db, "select IdProgetto, IdValuta, IdValutaReport, Tasso from CambiFissi")
         Assert.Equal({"10000002:1002:1001:130"}, t.Rows.Cast(Of DataRow).Select(Function(r) String.Format("{0}:{1}:{2}:{3:0}", r.ItemArray)))
     End Sub
+
+    ''' <summary>Funds sent (TransfersInviaPR) in KES in a month that no InforEuro period covers: the
+    ''' net in euro the form suggests comes from the latest rate before it (130), not rate 1.</summary>
+    <Fact>
+    Public Sub IlNettoInEuroPrendeIlCambioPrecedenteSeIlMeseNonHaPeriodo()
+        Azienda.Sql(Ditta.Db, "insert into CambiInfoEuro (IsoValuta, Inizio, Fine, Tasso) values ('KES', @p0, @p1, 130)", New Date(2024, 1, 1), New Date(2024, 2, 29))
+        Dim f = Apri("TransfersInviaPR")
+        Controllo(f, "IdDataBilancio").Text = "15/09/2024"
+        Scegli(f, "DataCombo3", 1002)
+        Controllo(f, "grossbirr").Text = "13000"
+        Dim netto = Controllo(f, "NetTransferred")
+        netto.Text = ""
+        Azienda.Evento(netto, "OnEnter", EventArgs.Empty)
+        Assert.Equal(100D, CDec(netto.Text))
+    End Sub
 End Class
