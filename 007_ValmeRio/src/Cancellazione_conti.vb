@@ -29,7 +29,7 @@ Friend Class Cancellazione_conti
                         sql = sql & vbCrLf & " from "
                         ' The table name comes from C_Progetto, so only the budget line in the
                         ' currently selected project's table is removed.
-                        sql = sql & NomeTabellaBdg.Nome_TabellaBudgetRaggr(C_Progetto)
+                        sql = sql & F_TabBudget(C_Progetto)
                         sql = sql & vbCrLf & " where "
                         sql = sql & vbCrLf & " idconto=" & C_Conto
                         EseguiSqlComm(sql)

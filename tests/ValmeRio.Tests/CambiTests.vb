@@ -49,7 +49,7 @@ Public Class CambiTests
     End Function
 
     ''' <summary>Clicks the form's Command1 answering Yes to its question, OK to the other messages.</summary>
-    Private Shared Function ConfermaSi(f As Form) As List(Of String)
+    Friend Shared Function ConfermaSi(f As Form) As List(Of String)
         Dim testi As New List(Of String)
         Dim t As New Timer With {.Interval = 200}
         AddHandler t.Tick, Sub()

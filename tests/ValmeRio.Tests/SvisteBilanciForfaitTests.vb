@@ -166,4 +166,20 @@ Public Class SvisteBilanciForfaitTests
         Azienda.Evento(netto, "OnEnter", EventArgs.Empty)
         Assert.Equal(100D, CDec(netto.Text))
     End Sub
+
+    ''' <summary>Budgets > delete a budget line (Cancellazione_conti, Command1) of a project with no
+    ''' main project: the unused account goes from conti and from the project's budget table.</summary>
+    <Fact>
+    Public Sub LaRigaDiBudgetCancellataLasciaLaTabellaDelBudget()
+        Azienda.Sql(Ditta.Db, "insert into progetti (ID, TitoloBreve, IdSede, Chiuso, IdValutaReport, Description) values (10000005, @p0, 2, 0, 1001, @p1)", "Strade Kenya", "Strade")
+        Azienda.Chiama("funzioniSynchroTabelleStandard", "CreaTabellaBudget", "Strade")
+        Azienda.Sql(Ditta.Db, "insert into conti (IdConto, NomeConto, ContoReport, IdChiave, IdProgetto, IdGruppoCoge, idgruppi, IdMastro, IDTipoConto) values (390, @p0, 'L03.1', 'L03.1', 10000005, 52, 'D.07', 4, 1)", "Asfalto")
+        Azienda.Sql(Ditta.Db, "insert into Strade (IDConto, Nomeconto, ContoReport) values (390, @p0, 'L03.1')", "Asfalto")
+        Dim f = Apri("Cancellazione_conti")
+        Scegli(f, "DCProgetto", 10000005)
+        Scegli(f, "DCBItem", 390)
+        CambiTests.ConfermaSi(f)
+        Assert.Equal(0, CInt(Azienda.Sql(Ditta.Db, "select count(*) from conti where IdConto = 390").Rows(0)(0)))
+        Assert.Equal(0, CInt(Azienda.Sql(Ditta.Db, "select count(*) from Strade").Rows(0)(0)))
+    End Sub
 End Class
