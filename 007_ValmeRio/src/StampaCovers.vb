@@ -198,9 +198,7 @@ Errore_Command1:
             N_End = Text2.Text + 0
         Else
             If IsNt(Text1.Text) = False Then
-                ' With an open range the start passed on is one below the typed number. For
-                ' example, 120 is passed as 119, matching the "> start minus one" filter.
-                N_Start = Text1.Text + 0 - 1
+                N_Start = Text1.Text + 0
                 C_rig = 0
                 C_rig = DataGrid1.Rows.Count - 1
                 ' The query orders by NumeroTransazione, so the last loaded row holds the highest

@@ -182,4 +182,25 @@ Public Class SvisteBilanciForfaitTests
         Assert.Equal(0, CInt(Azienda.Sql(Ditta.Db, "select count(*) from conti where IdConto = 390").Rows(0)(0)))
         Assert.Equal(0, CInt(Azienda.Sql(Ditta.Db, "select count(*) from Strade").Rows(0)(0)))
     End Sub
+
+    ''' <summary>Budgets > covers (ComBudget9, StampaCovers Command1) of the Nairobi office "from 2"
+    ''' with no end: the print's view StampaRegistrazione holds transactions 2 and 3, not 1.</summary>
+    <Fact>
+    Public Sub LeCopertineDalNumeroDueNonStampanoLaPrima()
+        Azienda.Sql(Ditta.Db, "insert into conti (IdConto, NomeConto, ContoReport, IdChiave, IdProgetto, IdGruppoCoge, idgruppi, IdMastro, IDTipoConto) values (396, @p0, 'B.7.2', 'B.7.2', 10000001, 52, 'B.7', 4, 1)", "Cancelleria")
+        For numero = 1 To 3
+            Azienda.Sql(Ditta.Db, "insert into partitadoppia (NumeroTransazione, IdSede, DataTransazione, DataReport, IdConto, IdGruppo, IdProgetto, IdProgettoRendiconto, IdValuta, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi, Description, IdSedeCompetenza, IdSedeAmm) values (@p0, 2, @p1, @p1, 396, 52, 10000001, 10000001, 1001, 50, 0, 50, 0, @p2, 2, 2)", numero, New Date(2024, 4, numero), "Spesa " & numero)
+        Next
+        Apri("Avvio_1")
+        Clic(Apri("avvio_budget"), "ComBudget9")
+        Dim f = Azienda.Maschera("StampaCovers")
+        Scegli(f, "DataCombo1", 2)
+        Controllo(f, "Text2").Text = ""
+        Dim dal = Controllo(f, "Text1")
+        dal.Text = "2"
+        Azienda.Evento(dal, "OnKeyPress", New KeyPressEventArgs(ChrW(13)))
+        Clic(f, "Command1")
+        Dim numeri = Azienda.Sql(Ditta.Db, "select distinct NumeroTransazione from StampaRegistrazione order by NumeroTransazione")
+        Assert.Equal({2, 3}, numeri.Rows.Cast(Of DataRow).Select(Function(r) CInt(r(0))))
+    End Sub
 End Class
