@@ -276,8 +276,7 @@ L0:
 
         ' Open recordsets are closed before this workstation's work tables are dropped.
         Close_rrcd()
-        cn.Execute("DROP TABLE [tempContiImportazione" & NomePc & "] ")
-        cn.Execute("DROP TABLE [tempConti" & NomePc & "] ")
+        cn.Execute("DROP TABLE [tempAics" & NomePc & "] ")
 
         Me.Close()
     End Sub

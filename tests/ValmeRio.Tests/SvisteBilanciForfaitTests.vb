@@ -203,4 +203,16 @@ Public Class SvisteBilanciForfaitTests
         Dim numeri = Azienda.Sql(Ditta.Db, "select distinct NumeroTransazione from StampaRegistrazione order by NumeroTransazione")
         Assert.Equal({2, 3}, numeri.Rows.Cast(Of DataRow).Select(Function(r) CInt(r(0))))
     End Sub
+
+    ''' <summary>Budgets > AICS import: closing the import form (ImportAics, Command4) drops this
+    ''' computer's staging table tempAics, which the menu's Button22 made, and closes the form.</summary>
+    <Fact>
+    Public Sub ChiudendoLImportAicsSiToglieLaSuaTabella()
+        Dim tabella = "tempAics" & CStr(Azienda.Campo("ApriDbSede", "NomePc"))
+        Azienda.Sql(Ditta.Db, "create table [" & tabella & "] (Category nvarchar(30) NULL, BItem nvarchar(50) NULL, NomeConto nvarchar(255) NULL, IdConto int NOT NULL default 0)")
+        Dim f = Apri("ImportAics")
+        Clic(f, "Command4")
+        Assert.False(Azienda.Visibile("ImportAics"))
+        Assert.Equal(0, CInt(Azienda.Sql(Ditta.Db, "select count(*) from sysobjects where name = @p0", tabella).Rows(0)(0)))
+    End Sub
 End Class
