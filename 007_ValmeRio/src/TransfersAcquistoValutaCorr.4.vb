@@ -257,6 +257,7 @@ Partial Friend Class TransfersAcquistoValutaCorr
 
       rrcd4.Update()
     End If
+    rrcd4.Close()
 
     ' Showing the number again means the next save of this form deletes and rewrites these rows.
     Numerotransazione_S.Text = Idtr
