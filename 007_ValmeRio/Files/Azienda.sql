@@ -2031,6 +2031,7 @@ CREATE TABLE  DatiAzienda(
  ,PartitaIva nvarchar (13)  NULL
  ,CodiceSia Char (5) NULL
 , EnteCBI nvarchar(25) NULL
+ ,IdentificativoCBI nvarchar (50) NULL
  ,ABI nvarChar(8) NULL
  ,CAB nvarChar (6) NULL
  ,CCORRENTE nvarchar (30)  NULL

@@ -250,6 +250,7 @@ Partial Module CreaTabelle_14
         ' IdPaese Char(2) behaves the same way.
         Ssql += vbCrLf & " ,CodiceSia Char (5) NULL"
         Ssql += vbCrLf & ", EnteCBI nvarchar(25) NULL"
+        Ssql += vbCrLf & " ,IdentificativoCBI nvarchar (50) NULL"
         Ssql += vbCrLf & " ,ABI nvarChar(8) NULL"
         Ssql += vbCrLf & " ,CAB nvarChar (6) NULL"
         Ssql += vbCrLf & " ,CCORRENTE nvarchar (30)  NULL"
