@@ -190,6 +190,10 @@ Partial Public Class Session
                 Dim j = Lexer.Close(t, i + 1)
                 u.AddRange(FunctionCall(k, t.GetRange(i + 2, j - i - 2)))
                 i = j + 1
+            ElseIf k.IsOp(".") AndAlso (units.Count = 0 OrElse Not atom.Last()) AndAlso i + 1 < t.Count AndAlso (t(i + 1).IsName OrElse t(i + 1).IsOp(".")) Then
+                ' A name's leading dots (.t, ..t, ...t) leave its server, database or schema to the default, as SQL Server reads them.
+                i += 1
+                Continue While
             ElseIf k.IsName AndAlso Not (k.Kind = TK.Word AndAlso Breakers.Contains(k.Text)) Then
                 ' A dotted name: a.b, a..b, a.b.c, a.*
                 Dim parts As New List(Of Tok) From {k}
