@@ -107,6 +107,7 @@ Friend Class VisualizzaSaldiRendicontiExtra
         PosDgv1 = DataGrid1.CurrentRow.Index
         If Not (IsNt(DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells(0).Value)) Then
             Id_conto = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("idconto").Value
+            Ripeti = True
 
             ' Id_conto must be set before the movements form loads, because that form reads the
             ' chosen account from it.
