@@ -72,6 +72,7 @@ Partial Friend Class Avvio_Cambi
 				On Error GoTo errori
 				Label1.Text = "Cambi InforEuro"
 				ImportazioneInforEuroTxt(CommonDialog1Open.FileName)
+				Apri_SCTemp()
 				Me.Refresh()
 				' Only rates starting after 2008 are copied from the temporary table into the main
 				' one.
@@ -135,6 +136,7 @@ Partial Friend Class Avvio_Cambi
 			If Not IsNt(CommonDialog1Open.FileName) Then
 				On Error GoTo errori
 				ImportazioneUICTxt(CommonDialog1Open.FileName)
+				Apri_SCTemp()
 				rrcd0.Open("select * from CambiUic where year(inizio) > 2008", cn_temp, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 				
 				If Not rrcd0.EOF Then

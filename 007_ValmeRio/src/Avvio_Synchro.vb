@@ -178,6 +178,7 @@ Friend Class Avvio_Synchro
         CommonDialog1Open.Filter = "Text files | *UN.txt"
         CommonDialog1Open.ShowDialog()
         If IsNt(CommonDialog1Open.FileName) = False Then ImportazioneUNTxt(CommonDialog1Open.FileName)
+        Apri_SCTemp()
 
         On Error GoTo CheckErr
         rrcd0.Open("Cambiun", cn_temp, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)

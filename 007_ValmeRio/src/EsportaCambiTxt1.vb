@@ -14,17 +14,16 @@ Module EsportaCambiTxt1
         Do While Not rrcd1.EOF
             sql = ""
 
-            ' Each value after the first is preceded by vbCrLf and ";". A row therefore spans one
-            ' line per field, and every line after the first begins with a semicolon; for example,
-            ' five fields take five lines.
+            ' Each value after the first is preceded by ";", so a row is one line, as the header is
+            ' and as the importers of ImportaTabelleCambi read it.
             sql = rrcd1.Fields("IdAutonumber").Value
-            sql = sql & vbCrLf & ";"
+            sql = sql & ";"
             sql = sql & rrcd1.Fields("IsoValuta").Value
-            sql = sql & vbCrLf & ";"
+            sql = sql & ";"
             sql = sql & rrcd1.Fields("Inizio").Value
-            sql = sql & vbCrLf & ";"
+            sql = sql & ";"
             sql = sql & rrcd1.Fields("Fine").Value
-            sql = sql & vbCrLf & ";"
+            sql = sql & ";"
             sql = sql & rrcd1.Fields("Tasso").Value
             objStreamWriter.WriteLine(sql)
             rrcd1.MoveNext()
@@ -52,13 +51,13 @@ errtab1:
         Do While Not rrcd1.EOF
             sql = ""
             sql = rrcd1.Fields("IdAutonumber").Value
-            sql = sql & vbCrLf & ";"
+            sql = sql & ";"
             sql = sql & rrcd1.Fields("IsoValuta").Value
-            sql = sql & vbCrLf & ";"
+            sql = sql & ";"
             sql = sql & rrcd1.Fields("Inizio").Value
-            sql = sql & vbCrLf & ";"
+            sql = sql & ";"
             sql = sql & rrcd1.Fields("Fine").Value
-            sql = sql & vbCrLf & ";"
+            sql = sql & ";"
             sql = sql & rrcd1.Fields("Tasso").Value
             objStreamWriter.WriteLine(sql)
             rrcd1.MoveNext()
@@ -80,13 +79,13 @@ errtab1:
         Do While Not rrcd1.EOF
             sql = ""
             sql = rrcd1.Fields("id").Value
-            sql = sql & vbCrLf & ";"
+            sql = sql & ";"
             sql = sql & rrcd1.Fields("IsoValuta").Value
-            sql = sql & vbCrLf & ";"
+            sql = sql & ";"
             sql = sql & rrcd1.Fields("Inizio").Value
-            sql = sql & vbCrLf & ";"
+            sql = sql & ";"
             sql = sql & rrcd1.Fields("Fine").Value
-            sql = sql & vbCrLf & ";"
+            sql = sql & ";"
             sql = sql & rrcd1.Fields("Tasso").Value
             objStreamWriter.WriteLine(sql)
             rrcd1.MoveNext()

@@ -180,7 +180,7 @@ Chiudi:
                     For st = 1 To Len(Stringa)
                         t = st
                         st = InStr(t, Stringa, ";")
-                        If IsNt(st) Then st = Len(Stringa)
+                        If IsNt(st) Then st = Len(Stringa) + 1
                         .Fields(s).Value = Mid(Stringa, t, st - t)
                         s = s + 1
                     Next
@@ -220,7 +220,7 @@ Chiudi:
                     For st = 1 To Len(Stringa)
                         t = st
                         st = InStr(t, Stringa, ";")
-                        If IsNt(st) Then st = Len(Stringa)
+                        If IsNt(st) Then st = Len(Stringa) + 1
                         .Fields(s).Value = Mid(Stringa, t, st - t)
                         s = s + 1
                     Next
@@ -259,7 +259,7 @@ Chiudi:
                     For st = 1 To Len(Stringa)
                         t = st
                         st = InStr(t, Stringa, ";")
-                        If IsNt(st) Then st = Len(Stringa)
+                        If IsNt(st) Then st = Len(Stringa) + 1
                         .Fields(s).Value = Mid(Stringa, t, st - t)
                         s = s + 1
                     Next
