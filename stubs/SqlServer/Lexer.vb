@@ -82,7 +82,8 @@ Public Module Lexer
                     j = sql.IndexOf("]"c, j + 2)
                 End While
                 If j < 0 Then j = n
-                r.Add(New Tok(TK.Name, sql.Substring(i + 1, Math.Max(0, Math.Min(j, n) - i - 1)).Replace("]]", "]")))
+                ' SQL Server ignores a name's trailing blanks when it compares names: [Id ] is the column Id.
+                r.Add(New Tok(TK.Name, sql.Substring(i + 1, Math.Max(0, Math.Min(j, n) - i - 1)).Replace("]]", "]").TrimEnd(" "c)))
                 i = j + 1
             ElseIf c = """"c Then
                 r.Add(New Tok(TK.Name, Quoted(sql, i, """"c)))
