@@ -202,18 +202,21 @@ Partial Public Class Session
     End Sub
 
     ''' Triggers that keep each datetime column as canonical text, whatever an INSERT or UPDATE writes
-    ''' (a string in another layout, a number of days), as SQL Server converts on assignment.
+    ''' (a string in another layout, a number of days), and each bit column as 0 or 1 (any other
+    ''' number is 1), as SQL Server converts on assignment.
     Private Sub DateTriggers(qualified As String)
         Dim schema = "", table = ""
         SplitQualified(qualified, schema, table)
         If qualified.StartsWith("[#") Then schema = "temp"
-        Dim cols = Query("SELECT name FROM pragma_table_info('" & table.Replace("'", "''") & "', '" & schema.Trim("["c, "]"c) & "') WHERE lower(type) LIKE '%date%'").Rows.Select(Function(r) "[" & CStr(r(0)) & "]").ToList()
+        Dim info = Query("SELECT name, lower(type) = 'bit' FROM pragma_table_info('" & table.Replace("'", "''") & "', '" & schema.Trim("["c, "]"c) & "') WHERE lower(type) LIKE '%date%' OR lower(type) = 'bit'").Rows
+        Dim cols = info.Select(Function(r) "[" & CStr(r(0)) & "]").ToList()
         Dim prefix = If(schema = "temp", "temp.", schema & ".")
         Dim trig = "[__dt_" & table & "_"
         NonQuery("DROP TRIGGER IF EXISTS " & prefix & trig & "i]")
         NonQuery("DROP TRIGGER IF EXISTS " & prefix & trig & "u]")
         If cols.Count = 0 Then Return
-        Dim body = String.Join(" ", cols.Select(Function(c) "UPDATE [" & table & "] SET " & c & " = tsql('convert', 'datetime', " & c & ") WHERE rowid = NEW.rowid AND " & c & " IS NOT NULL AND (typeof(" & c & ") <> 'text' OR " & c & " NOT GLOB '[0-9][0-9][0-9][0-9]-[0-9][0-9]-[0-9][0-9] [0-9][0-9]:[0-9][0-9]:[0-9][0-9].[0-9][0-9][0-9]');"))
+        Dim body = String.Join(" ", cols.Select(Function(c, n) If(CLng(info(n)(1)) = 1, "UPDATE [" & table & "] SET " & c & " = tsql('convert', 'bit', " & c & ") WHERE rowid = NEW.rowid AND " & c & " NOT IN (0, 1);",
+            "UPDATE [" & table & "] SET " & c & " = tsql('convert', 'datetime', " & c & ") WHERE rowid = NEW.rowid AND " & c & " IS NOT NULL AND (typeof(" & c & ") <> 'text' OR " & c & " NOT GLOB '[0-9][0-9][0-9][0-9]-[0-9][0-9]-[0-9][0-9] [0-9][0-9]:[0-9][0-9]:[0-9][0-9].[0-9][0-9][0-9]');")))
         NonQuery("CREATE TRIGGER " & prefix & trig & "i] AFTER INSERT ON [" & table & "] BEGIN " & body & " END")
         NonQuery("CREATE TRIGGER " & prefix & trig & "u] AFTER UPDATE OF " & String.Join(", ", cols) & " ON [" & table & "] BEGIN " & body & " END")
     End Sub
