@@ -331,8 +331,17 @@ Partial Public Class Session
             body = body.GetRange(1, body.Count - 2)
         End While
         If replace Then NonQuery("DROP VIEW IF EXISTS " & name)
-        NonQuery("CREATE VIEW " & name & cols & " AS " & Lexer.Join(Expr(body)))
+        viewBody = True
+        Try
+            body = Expr(body)
+        Finally
+            viewBody = False
+        End Try
+        NonQuery("CREATE VIEW " & name & cols & " AS " & Lexer.Join(body))
     End Sub
+
+    ''' Whether Expr reads a view's body (see SystemView).
+    Private viewBody As Boolean
 
     Private Sub CreateIndex(t As List(Of Tok))
         Dim unique = t.Take(4).Any(Function(x) x.Is_("UNIQUE"))

@@ -44,14 +44,17 @@ Partial Public Class Session
     ''' A system view of the database under schema s, as a SQLite subquery; Nothing if the name is none.
     Private Function SystemView(name As String, s As String) As String
         Dim m = SchemaFor("master")
+        ' A view reads its own database's catalogue, under whatever name that database is attached.
+        Dim f = If(viewBody AndAlso s = "main", "", s & ".")
+        Dim info = "pragma_table_info(m.name" & If(f = "", "", ", '" & s.Trim("["c, "]"c) & "'") & ")"
         Dim objects = "SELECT name COLLATE NOCASE AS name, rowid AS id, rowid AS object_id, CASE type WHEN 'table' THEN 'U' ELSE 'V' END AS xtype, CASE type WHEN 'table' THEN 'U' ELSE 'V' END AS type, " &
                       "CASE type WHEN 'table' THEN 'USER_TABLE' ELSE 'VIEW' END AS type_desc, 1 AS uid, 1 AS schema_id, 0 AS parent_obj, 0 AS parent_object_id, '2000-01-01 00:00:00.000' AS crdate, '2000-01-01 00:00:00.000' AS create_date, 0 AS is_ms_shipped " &
-                      "FROM " & s & ".sqlite_master WHERE type IN ('table', 'view') AND name NOT LIKE 'sqlite%' AND name NOT LIKE '\_\_%' ESCAPE '\'"
-        Dim procs = " UNION ALL SELECT name, 1000000 + rowid, 1000000 + rowid, 'P', 'P', 'SQL_STORED_PROCEDURE', 1, 1, 0, 0, '2000-01-01 00:00:00.000', '2000-01-01 00:00:00.000', 0 FROM " & s & ".__procedures"
+                      "FROM " & f & "sqlite_master WHERE type IN ('table', 'view') AND name NOT LIKE 'sqlite%' AND name NOT LIKE '\_\_%' ESCAPE '\'"
+        Dim procs = " UNION ALL SELECT name, 1000000 + rowid, 1000000 + rowid, 'P', 'P', 'SQL_STORED_PROCEDURE', 1, 1, 0, 0, '2000-01-01 00:00:00.000', '2000-01-01 00:00:00.000', 0 FROM " & f & "__procedures"
         If s = "temp" Then procs = ""
         Dim columns = "SELECT p.name COLLATE NOCASE AS name, m.rowid AS id, m.rowid AS object_id, p.cid + 1 AS colid, p.cid + 1 AS column_id, p.type AS type_name, " &
                       "CASE WHEN p.pk = 1 AND upper(p.type) = 'INTEGER' THEN 1 ELSE 0 END AS is_identity, 1 - p.""notnull"" AS is_nullable, m.name AS table_name, p.dflt_value AS dflt_value " &
-                      "FROM " & s & ".sqlite_master m JOIN pragma_table_info(m.name, '" & s.Trim("["c, "]"c) & "') p WHERE m.type IN ('table', 'view') AND m.name NOT LIKE 'sqlite%' AND m.name NOT LIKE '\_\_%' ESCAPE '\'"
+                      "FROM " & f & "sqlite_master m JOIN " & info & " p WHERE m.type IN ('table', 'view') AND m.name NOT LIKE 'sqlite%' AND m.name NOT LIKE '\_\_%' ESCAPE '\'"
         Dim dbName = If(s = "main", Database, If(s = "temp", "tempdb", s.Trim("["c, "]"c)))
         Select Case name.ToLowerInvariant()
             Case "sysobjects", "objects", "sys.objects", "sys.sysobjects", "all_objects" : Return objects & procs
@@ -68,17 +71,17 @@ Partial Public Class Session
             Case "master_files", "sys.master_files", "sysaltfiles"
                 Return "SELECT database_id, file_id, name, physical_name, physical_name AS filename, type, type_desc FROM " & m & ".master_files"
             Case "information_schema.tables"
-                Return "SELECT '" & dbName.Replace("'", "''") & "' AS TABLE_CATALOG, 'dbo' AS TABLE_SCHEMA, name COLLATE NOCASE AS TABLE_NAME, CASE type WHEN 'table' THEN 'BASE TABLE' ELSE 'VIEW' END AS TABLE_TYPE FROM " & s & ".sqlite_master WHERE type IN ('table', 'view') AND name NOT LIKE 'sqlite%' AND name NOT LIKE '\_\_%' ESCAPE '\'"
+                Return "SELECT '" & dbName.Replace("'", "''") & "' AS TABLE_CATALOG, 'dbo' AS TABLE_SCHEMA, name COLLATE NOCASE AS TABLE_NAME, CASE type WHEN 'table' THEN 'BASE TABLE' ELSE 'VIEW' END AS TABLE_TYPE FROM " & f & "sqlite_master WHERE type IN ('table', 'view') AND name NOT LIKE 'sqlite%' AND name NOT LIKE '\_\_%' ESCAPE '\'"
             Case "information_schema.views"
-                Return "SELECT '" & dbName.Replace("'", "''") & "' AS TABLE_CATALOG, 'dbo' AS TABLE_SCHEMA, name COLLATE NOCASE AS TABLE_NAME, sql AS VIEW_DEFINITION FROM " & s & ".sqlite_master WHERE type = 'view'"
+                Return "SELECT '" & dbName.Replace("'", "''") & "' AS TABLE_CATALOG, 'dbo' AS TABLE_SCHEMA, name COLLATE NOCASE AS TABLE_NAME, sql AS VIEW_DEFINITION FROM " & f & "sqlite_master WHERE type = 'view'"
             Case "information_schema.routines"
-                Return "SELECT '" & dbName.Replace("'", "''") & "' AS ROUTINE_CATALOG, 'dbo' AS ROUTINE_SCHEMA, name COLLATE NOCASE AS ROUTINE_NAME, 'PROCEDURE' AS ROUTINE_TYPE FROM " & s & ".__procedures"
+                Return "SELECT '" & dbName.Replace("'", "''") & "' AS ROUTINE_CATALOG, 'dbo' AS ROUTINE_SCHEMA, name COLLATE NOCASE AS ROUTINE_NAME, 'PROCEDURE' AS ROUTINE_TYPE FROM " & f & "__procedures"
             Case "information_schema.columns"
                 Return "SELECT '" & dbName.Replace("'", "''") & "' AS TABLE_CATALOG, 'dbo' AS TABLE_SCHEMA, m.name COLLATE NOCASE AS TABLE_NAME, p.name COLLATE NOCASE AS COLUMN_NAME, p.cid + 1 AS ORDINAL_POSITION, " &
                        "p.dflt_value AS COLUMN_DEFAULT, CASE p.""notnull"" WHEN 1 THEN 'NO' ELSE 'YES' END AS IS_NULLABLE, " &
                        "replace(lower(CASE WHEN upper(p.type) = 'INTEGER' THEN 'int' WHEN instr(p.type, '(') > 0 THEN substr(p.type, 1, instr(p.type, '(') - 1) ELSE p.type END), ' text', '') AS DATA_TYPE, " &
                        "CASE WHEN p.type LIKE '%char%' THEN CAST(substr(p.type, instr(p.type, '(') + 1) AS INTEGER) END AS CHARACTER_MAXIMUM_LENGTH " &
-                       "FROM " & s & ".sqlite_master m JOIN pragma_table_info(m.name, '" & s.Trim("["c, "]"c) & "') p WHERE m.type IN ('table', 'view') AND m.name NOT LIKE 'sqlite%' AND m.name NOT LIKE '\_\_%' ESCAPE '\'"
+                       "FROM " & f & "sqlite_master m JOIN " & info & " p WHERE m.type IN ('table', 'view') AND m.name NOT LIKE 'sqlite%' AND m.name NOT LIKE '\_\_%' ESCAPE '\'"
         End Select
         Return Nothing
     End Function
