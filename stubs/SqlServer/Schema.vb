@@ -223,22 +223,46 @@ Partial Public Class Session
 
     Private dateColsVersion As String
     Private dateCols As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
+    Private textCols As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
+    ''' The names last read for each database, shared by the sessions: its tables' definitions, datetime names, text names.
+    Private Shared ReadOnly columnNames As New Dictionary(Of String, Object())(StringComparer.OrdinalIgnoreCase)
 
-    ''' Names of the datetime columns of the current database's tables (a string compared with one is read as a date).
+    ''' Names of the datetime columns of the current database's tables (a string compared with one is read as a date);
+    ''' in textCols, those of the columns that are text in every table that has them.
     Private Function DateColumns() As HashSet(Of String)
-        Dim v = Database & ":" & Catalog.Scalar(Db, "PRAGMA schema_version")
-        If v <> dateColsVersion Then
-            dateCols.Clear()
-            Using cmd = Db.CreateCommand()
-                cmd.CommandText = "SELECT DISTINCT p.name FROM sqlite_master m JOIN pragma_table_info(m.name) p WHERE m.type = 'table' AND lower(p.type) LIKE '%date%'"
-                Using rd = cmd.ExecuteReader()
-                    While rd.Read()
-                        dateCols.Add(rd.GetString(0))
-                    End While
-                End Using
-            End Using
-            dateColsVersion = v
+        Dim v = Database & ":" & Catalog.Generation(Database) & ":" & Catalog.Scalar(Db, "PRAGMA schema_version")
+        If v = dateColsVersion Then Return dateCols
+        dateColsVersion = v
+        ' A view, index or trigger changes the schema's version and no table's columns: the names are read
+        ' again only when the tables' definitions differ from those they were last read from.
+        Dim tables As String
+        Using cmd = Db.CreateCommand()
+            cmd.CommandText = "SELECT group_concat(sql, ';') FROM sqlite_master WHERE type = 'table'"
+            tables = Catalog.Generation(Database) & ":" & Convert.ToString(cmd.ExecuteScalar())
+        End Using
+        Dim known As Object() = Nothing
+        SyncLock columnNames
+            columnNames.TryGetValue(Database, known)
+        End SyncLock
+        If known IsNot Nothing AndAlso CStr(known(0)) = tables Then
+            dateCols = CType(known(1), HashSet(Of String))
+            textCols = CType(known(2), HashSet(Of String))
+            Return dateCols
         End If
+        dateCols = New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
+        textCols = New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
+        Using cmd = Db.CreateCommand()
+            cmd.CommandText = "SELECT p.name, max(lower(p.type) LIKE '%date%'), min(lower(p.type) LIKE '%char%' OR lower(p.type) IN ('text', 'ntext')) FROM sqlite_master m JOIN pragma_table_info(m.name) p WHERE m.type = 'table' GROUP BY p.name COLLATE NOCASE"
+            Using rd = cmd.ExecuteReader()
+                While rd.Read()
+                    If rd.GetInt64(1) = 1 Then dateCols.Add(rd.GetString(0))
+                    If rd.GetInt64(2) = 1 Then textCols.Add(rd.GetString(0))
+                End While
+            End Using
+        End Using
+        SyncLock columnNames
+            columnNames(Database) = {tables, dateCols, textCols}
+        End SyncLock
         Return dateCols
     End Function
 

@@ -387,6 +387,7 @@ Partial Public Class Session
         If fromAt < 0 Then
             Dim rows As String = Nothing
             table = ViewBase(table, rows)
+            assignments = True
             sql.Append(table & " SET " & Lexer.Join(Expr(sets)))
             If where.Count > 0 Then sql.Append(" WHERE (" & Lexer.Join(Expr(where)) & ")")
             If rows IsNot Nothing Then sql.Append(If(where.Count > 0, " AND ", " WHERE ") & "rowid IN (" & rows & ")")
@@ -404,6 +405,7 @@ Partial Public Class Session
                 sql.Append(table)
                 fromList = t.GetRange(fromAt + 1, If(whereAt >= 0, whereAt, t.Count) - fromAt - 1)
             End If
+            assignments = True
             sql.Append(" SET " & Lexer.Join(Expr(sets)))
             If fromList.Count > 0 Then sql.Append(" FROM " & Lexer.Join(Expr(fromList)))
             If where.Count > 0 Then conds.Add(where)

@@ -129,6 +129,8 @@ Partial Public Class Session
 
     ''' A T-SQL expression, query or statement tail as SQLite reads it.
     Public Function Expr(t As List(Of Tok)) As List(Of Tok)
+        Dim setList = assignments
+        assignments = False
         t = NestJoins(t)
         Dim units As New List(Of List(Of Tok))   ' each an operand piece or one operator/keyword
         Dim atom As New List(Of Boolean)
@@ -231,6 +233,7 @@ Partial Public Class Session
             units.Add(u) : atom.Add(isAtom)
         End While
         DateLiterals(units)
+        If Not setList Then NumbersWithText(units)
         Dim r2 = FlattenUnits(AdditiveChains(units, atom))
         If limit IsNot Nothing Then r2.Add(Raw("LIMIT " & limit))
         Return r2
@@ -260,6 +263,25 @@ Partial Public Class Session
             If Not near Then Continue For
             Dim d As Date
             If Funcs.TryParseDate(s, 0, d) Then units(k) = New List(Of Tok) From {New Tok(TK.Str, Funcs.Canon(d))}
+        Next
+    End Sub
+
+    ''' Whether the next Expr reads an UPDATE's SET list, whose name = value pairs are no comparisons.
+    Private assignments As Boolean
+
+    ''' A text column compared with a number is read as a number, as SQL Server converts the side of lower
+    ''' data type precedence (PartitaIva = 09876543210 finds '09876543210'); a name that is text in every table.
+    Private Sub NumbersWithText(units As List(Of List(Of Tok)))
+        Dim isOp = Function(k As Integer) k >= 0 AndAlso k < units.Count AndAlso units(k).Count = 1 AndAlso units(k)(0).Kind = TK.Op AndAlso Comparisons.Contains(units(k)(0).Text)
+        Dim cols As HashSet(Of String) = Nothing
+        For k = 0 To units.Count - 1
+            If units(k).Count <> 1 OrElse units(k)(0).Kind <> TK.Num OrElse units(k)(0).Text.StartsWith("X'") Then Continue For
+            For Each c In {k - 2, k + 2}
+                If Not isOp((k + c) \ 2) OrElse c < 0 OrElse c >= units.Count OrElse units(c).Count <> 1 OrElse units(c)(0).Kind <> TK.Op Then Continue For
+                Dim txt = units(c)(0).Text
+                If cols Is Nothing Then DateColumns() : cols = textCols
+                If cols.Contains(txt.Substring(txt.LastIndexOf("."c) + 1).Trim("["c, "]"c)) Then units(c) = New List(Of Tok) From {Raw("tsql('cast', " & txt & ", 'float')")}
+            Next
         Next
     End Sub
 
