@@ -25,6 +25,7 @@ Partial Public Class Session
                 Dim msg = tds.ReadMessage(type)
                 If msg Is Nothing Then Exit Do
                 Out = New TokenWriter
+                If tds.Reset Then ResetConnection()
                 Select Case type
                     Case &H12 : tds.Send(4, PreloginReply())
                     Case &H10
@@ -88,6 +89,7 @@ Partial Public Class Session
             End If
             Database = name
         End If
+        loginDatabase = Database
         OpenDb()
         Out.LoginAck("Microsoft SQL Server")
         Out.EnvChange(1, Database, "master")
@@ -99,6 +101,23 @@ Partial Public Class Session
         Out.Done(&HFD, 0, 0, 0)
         Return True
     End Function
+
+    ''' The database the login named (master if none).
+    Private loginDatabase As String
+
+    ''' A pooled connection taken again: SQL Server resets its session (sp_reset_connection), back in the
+    ''' login's database, without its temporary tables and transaction (005's cn_temp, reopened after a
+    ''' USE of the branch database, could not drop that database again).
+    Private Sub ResetConnection()
+        If tranCount > 0 Then RollbackTran()
+        For Each r In Query("SELECT name FROM temp.sqlite_master WHERE type = 'table'").Rows
+            NonQuery("DROP TABLE temp.[" & CStr(r(0)) & "]")
+        Next
+        If String.Equals(Database, loginDatabase, StringComparison.OrdinalIgnoreCase) Then Return
+        CloseDb()
+        Database = If(Catalog.Find(loginDatabase), "master")
+        OpenDb()
+    End Sub
 
     ''' Skips ALL_HEADERS at the start of a request.
     Private Shared Function AfterHeaders(m As Byte()) As Integer

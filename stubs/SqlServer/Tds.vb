@@ -5,6 +5,8 @@ Imports System.Text
 Public Class TdsStream
     Private ReadOnly s As Stream
     Public PacketSize As Integer = 4096
+    ''' Whether the last message asked for the session to be reset (RESETCONNECTION: a pooled connection taken again).
+    Public Reset As Boolean
 
     Public Sub New(stream As Stream)
         s = stream
@@ -14,9 +16,11 @@ Public Class TdsStream
     Public Function ReadMessage(ByRef type As Byte) As Byte()
         Dim ms As New MemoryStream
         Dim hdr(7) As Byte
+        Reset = False
         Do
             If Not ReadFull(hdr, 8) Then Return Nothing
             type = hdr(0)
+            If (hdr(1) And &H8) <> 0 Then Reset = True
             Dim len = (CInt(hdr(2)) << 8) Or hdr(3)
             If len < 8 Then Return Nothing
             Dim body(len - 9) As Byte
