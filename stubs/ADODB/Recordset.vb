@@ -451,6 +451,8 @@ Public Class Recordset
         End If
         Dim row = CurrentRow()
         If LockType = LockTypeEnum.adLockReadOnly Then Throw AdoError.Create(AdoError.NotAllowed)
+        ' The row's pending edits go with it, as in ADO.
+        CancelUpdate()
         Dim cmd = NewWriteCommand("")
         cmd.CommandText = "DELETE FROM " & mBase & WhereClause(row, cmd)
         Execute(cmd, True)
