@@ -202,40 +202,67 @@ Partial Public Class Session
     End Sub
 
     ''' Triggers that keep each datetime column as canonical text, whatever an INSERT or UPDATE writes
-    ''' (a string in another layout, a number of days), as SQL Server converts on assignment.
+    ''' (a string in another layout, a number of days), and each bit column as 0 or 1 (any other
+    ''' number is 1), as SQL Server converts on assignment.
     Private Sub DateTriggers(qualified As String)
         Dim schema = "", table = ""
         SplitQualified(qualified, schema, table)
         If qualified.StartsWith("[#") Then schema = "temp"
-        Dim cols = Query("SELECT name FROM pragma_table_info('" & table.Replace("'", "''") & "', '" & schema.Trim("["c, "]"c) & "') WHERE lower(type) LIKE '%date%'").Rows.Select(Function(r) "[" & CStr(r(0)) & "]").ToList()
+        Dim info = Query("SELECT name, lower(type) = 'bit' FROM pragma_table_info('" & table.Replace("'", "''") & "', '" & schema.Trim("["c, "]"c) & "') WHERE lower(type) LIKE '%date%' OR lower(type) = 'bit'").Rows
+        Dim cols = info.Select(Function(r) "[" & CStr(r(0)) & "]").ToList()
         Dim prefix = If(schema = "temp", "temp.", schema & ".")
         Dim trig = "[__dt_" & table & "_"
         NonQuery("DROP TRIGGER IF EXISTS " & prefix & trig & "i]")
         NonQuery("DROP TRIGGER IF EXISTS " & prefix & trig & "u]")
         If cols.Count = 0 Then Return
-        Dim body = String.Join(" ", cols.Select(Function(c) "UPDATE [" & table & "] SET " & c & " = tsql('convert', 'datetime', " & c & ") WHERE rowid = NEW.rowid AND " & c & " IS NOT NULL AND (typeof(" & c & ") <> 'text' OR " & c & " NOT GLOB '[0-9][0-9][0-9][0-9]-[0-9][0-9]-[0-9][0-9] [0-9][0-9]:[0-9][0-9]:[0-9][0-9].[0-9][0-9][0-9]');"))
+        Dim body = String.Join(" ", cols.Select(Function(c, n) If(CLng(info(n)(1)) = 1, "UPDATE [" & table & "] SET " & c & " = tsql('convert', 'bit', " & c & ") WHERE rowid = NEW.rowid AND " & c & " NOT IN (0, 1);",
+            "UPDATE [" & table & "] SET " & c & " = tsql('convert', 'datetime', " & c & ") WHERE rowid = NEW.rowid AND " & c & " IS NOT NULL AND (typeof(" & c & ") <> 'text' OR " & c & " NOT GLOB '[0-9][0-9][0-9][0-9]-[0-9][0-9]-[0-9][0-9] [0-9][0-9]:[0-9][0-9]:[0-9][0-9].[0-9][0-9][0-9]');")))
         NonQuery("CREATE TRIGGER " & prefix & trig & "i] AFTER INSERT ON [" & table & "] BEGIN " & body & " END")
         NonQuery("CREATE TRIGGER " & prefix & trig & "u] AFTER UPDATE OF " & String.Join(", ", cols) & " ON [" & table & "] BEGIN " & body & " END")
     End Sub
 
     Private dateColsVersion As String
     Private dateCols As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
+    Private textCols As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
+    ''' The names last read for each database, shared by the sessions: its tables' definitions, datetime names, text names.
+    Private Shared ReadOnly columnNames As New Dictionary(Of String, Object())(StringComparer.OrdinalIgnoreCase)
 
-    ''' Names of the datetime columns of the current database's tables (a string compared with one is read as a date).
+    ''' Names of the datetime columns of the current database's tables (a string compared with one is read as a date);
+    ''' in textCols, those of the columns that are text in every table that has them.
     Private Function DateColumns() As HashSet(Of String)
-        Dim v = Database & ":" & Catalog.Scalar(Db, "PRAGMA schema_version")
-        If v <> dateColsVersion Then
-            dateCols.Clear()
-            Using cmd = Db.CreateCommand()
-                cmd.CommandText = "SELECT DISTINCT p.name FROM sqlite_master m JOIN pragma_table_info(m.name) p WHERE m.type = 'table' AND lower(p.type) LIKE '%date%'"
-                Using rd = cmd.ExecuteReader()
-                    While rd.Read()
-                        dateCols.Add(rd.GetString(0))
-                    End While
-                End Using
-            End Using
-            dateColsVersion = v
+        Dim v = Database & ":" & Catalog.Generation(Database) & ":" & Catalog.Scalar(Db, "PRAGMA schema_version")
+        If v = dateColsVersion Then Return dateCols
+        dateColsVersion = v
+        ' A view, index or trigger changes the schema's version and no table's columns: the names are read
+        ' again only when the tables' definitions differ from those they were last read from.
+        Dim tables As String
+        Using cmd = Db.CreateCommand()
+            cmd.CommandText = "SELECT group_concat(sql, ';') FROM sqlite_master WHERE type = 'table'"
+            tables = Catalog.Generation(Database) & ":" & Convert.ToString(cmd.ExecuteScalar())
+        End Using
+        Dim known As Object() = Nothing
+        SyncLock columnNames
+            columnNames.TryGetValue(Database, known)
+        End SyncLock
+        If known IsNot Nothing AndAlso CStr(known(0)) = tables Then
+            dateCols = CType(known(1), HashSet(Of String))
+            textCols = CType(known(2), HashSet(Of String))
+            Return dateCols
         End If
+        dateCols = New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
+        textCols = New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
+        Using cmd = Db.CreateCommand()
+            cmd.CommandText = "SELECT p.name, max(lower(p.type) LIKE '%date%'), min(lower(p.type) LIKE '%char%' OR lower(p.type) IN ('text', 'ntext')) FROM sqlite_master m JOIN pragma_table_info(m.name) p WHERE m.type = 'table' GROUP BY p.name COLLATE NOCASE"
+            Using rd = cmd.ExecuteReader()
+                While rd.Read()
+                    If rd.GetInt64(1) = 1 Then dateCols.Add(rd.GetString(0))
+                    If rd.GetInt64(2) = 1 Then textCols.Add(rd.GetString(0))
+                End While
+            End Using
+        End Using
+        SyncLock columnNames
+            columnNames(Database) = {tables, dateCols, textCols}
+        End SyncLock
         Return dateCols
     End Function
 
@@ -328,8 +355,17 @@ Partial Public Class Session
             body = body.GetRange(1, body.Count - 2)
         End While
         If replace Then NonQuery("DROP VIEW IF EXISTS " & name)
-        NonQuery("CREATE VIEW " & name & cols & " AS " & Lexer.Join(Expr(body)))
+        viewBody = True
+        Try
+            body = Expr(body)
+        Finally
+            viewBody = False
+        End Try
+        NonQuery("CREATE VIEW " & name & cols & " AS " & Lexer.Join(body))
     End Sub
+
+    ''' Whether Expr reads a view's body (see SystemView).
+    Private viewBody As Boolean
 
     Private Sub CreateIndex(t As List(Of Tok))
         Dim unique = t.Take(4).Any(Function(x) x.Is_("UNIQUE"))
