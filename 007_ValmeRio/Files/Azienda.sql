@@ -7130,3 +7130,85 @@ GO
 -- boxes (CaricaValore("contatt1", "nomeesocietà", ...)); no schema builder of the parts makes it.
 CREATE VIEW contatt1 AS SELECT IdContatto, NomeSocietà AS NomeESocietà FROM contatti
 GO
+-- The e-invoices that 005's imports (ImportaFE, ImportaFEIVA_ACQ, ImportaFEIVA_VEN) and 007's bank
+-- imports (ImportaBancheRH, ImportaBancheEsito) store, and the lists of Avvio_Iva and
+-- Avvio_contabilita read: 009's CreaFattureElettroniche's table with its later columns, the badge
+-- ones of its ALTERs and those of the imports' withholding and pension fund (their work table
+-- FE_Temp's types). No schema builder a new company runs makes it.
+CREATE TABLE  FattureElettroniche(
+ IDNum int NOT NULL  IDENTITY(1,1) 
+ ,Id int NULL
+ ,IdPaese nvarchar (2)  NULL
+ ,IdCodice nvarchar (20)  NULL
+ ,FormatoTrasmissione nvarchar (10)  NULL
+ ,CodiceDestinatario nvarchar (50)  NULL
+ ,PartitaIva nvarchar (13)  NULL
+ ,CodiceFiscale nvarchar (16)  NULL
+ ,NomeSocietà nvarchar (50)  NULL
+ ,Indirizzo nvarchar (255)  NULL
+ ,CAP nvarchar (20)  NULL
+ ,Città nvarchar (50)  NULL
+ ,StatoOProvincia nvarchar (20)  NULL
+ ,Nazione nvarchar (2)  NULL
+ ,IdPaesePIVA nvarchar (2)  NULL
+ ,IdParIvaC nvarchar (20)  NULL
+ ,TipoDocumento nvarchar (4)  NULL
+ ,ISOVal nvarchar (4)  NULL
+ ,Data smalldatetime NULL
+ ,Numero nvarchar (50)  NULL
+ ,ImportoTotaleDocumento Decimal (18,2) NULL 
+ ,Causale nvarchar (250)  NULL
+ ,NumeroLinea int NULL
+ ,Descrizione nvarchar (MAX)  NULL
+ ,Quantita Decimal (18,2) NULL 
+ ,PrezzoUnitario Decimal (18,2) NULL 
+ ,PrezzoTotale Decimal (18,2) NULL 
+ ,AliquotaIVA Decimal (4,2) NULL 
+ ,QuotaIVA Decimal (18,2) NULL 
+ ,AliquotaIVAT Decimal (4,2) NULL 
+ ,ImponibileImporto Decimal (18,2) NULL 
+ ,Imposta Decimal (18,2) NULL 
+ ,EsigibilitaIVA nvarchar (5)  NULL
+ ,RiferimentoNormativo nvarchar (100)  NULL
+ ,CondizioniPagamento nvarchar (4)  NULL
+ ,ModalitaPagamento nvarchar (4)  NULL
+ ,DataScadenzaPagamento smalldatetime NULL
+ ,ImportoPagamento Decimal (18,2) NULL 
+ ,IBAN nvarchar (50)  NULL
+ ,DataTransazione smalldatetime NULL
+ ,DataReport smalldatetime NULL
+ ,NumeroFatturaIva int NULL
+ ,SezIva int NULL
+ ,NumeroTransazione int NULL
+ ,IdSede int NULL
+ ,IdContatto int NULL
+ ,IdValuta int NULL
+ ,IdProgettoRendiconto int NULL
+ ,IdProgetto int NULL
+ ,IdConto int NULL
+ ,IdGruppo int NULL
+ ,IdContoIva int NULL
+ ,IdTraiva int NULL
+ ,IdSedeComp int NULL
+ ,IdSedeAmm int NULL
+ ,IdPagamento int NULL
+ ,TipoIva nvarchar (2)  NULL
+ ,QuotaDeduzione float NULL
+ ,Deducibile bit NOT NULL  DEFAULT (1)
+ ,QuotaIvaDed Decimal (18,2) NULL 
+ ,ImpRF nvarchar (10)  NULL
+ ,RitFisc Decimal (18,2) NULL 
+ ,AlRitFisc Decimal (6,2) NULL 
+ ,CausaleRF nvarchar (10)  NULL
+ ,TipoCassa nvarchar (10)  NULL
+ ,AlCassa Decimal (6,2) NULL 
+ ,ImportoCassa Decimal (18,2) NULL 
+ ,ImponibileCassa Decimal (18,2) NULL 
+ ,AliquotaIVACassa Decimal (6,2) NULL 
+ ,RitCassa nvarchar (10)  NULL
+ ,IdContoCassa int NULL
+ ,IdContoRF int NULL
+ ,IdContattoBadge int NULL
+ ,Badge nvarchar (20)  NULL
+ )
+GO
