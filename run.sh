@@ -61,7 +61,9 @@ layout() {
     printf '%s' "$SERVER" > "$c/NomeServer.txt"
     printf '%s' "$SERVER" > "$c/NomeServerLocal.txt"
     cp -n "$ROOT"/007_ValmeRio/Files/* "$c/Files/"
-    cp -n "$ROOT"/007_ValmeRio/Files/npw_locale_sql.mdb "$c/cogedati/"
+    cp -n "$ROOT"/007_ValmeRio/Files/{npw,prireno}_locale_sql.mdb "$c/cogedati/"
+    # 005's Creadblocale and 008's PrirenoLogon name the second print database with a capital too.
+    ln -sfn prireno_locale_sql.mdb "$c/Files/Prireno_locale_sql.mdb"; ln -sfn prireno_locale_sql.mdb "$c/cogedati/Prireno_locale_sql.mdb"
 }
 
 port_open() { (exec 3<>"/dev/tcp/127.0.0.1/$PORT") 2>/dev/null; }
@@ -82,7 +84,8 @@ server() {
 
 # On a server that holds no company yet, the programs have nothing to open: the start makes the
 # company register (as 008's installer makes it) and one company, "Azienda Demo", whose tables are
-# those of 007's schema builder (007_ValmeRio/Files/Azienda.sql), with its head office.
+# those of 007's schema builder (007_ValmeRio/Files/Azienda.sql), with its head office and, as
+# CaricaTrainingBak registers a company, the print database npw_locale_sql.mdb.
 demo() {
     cat > "$RUN/demo.csx" <<CSX
 using System.Data.SqlClient;
@@ -103,8 +106,8 @@ if (System.Convert.ToInt32(new SqlCommand("SELECT count(*) FROM link_programma",
     foreach (var batch in System.Text.RegularExpressions.Regex.Split(System.IO.File.ReadAllText("$ROOT/007_ValmeRio/Files/Azienda.sql"), @"^GO\s*$", System.Text.RegularExpressions.RegexOptions.Multiline))
         if (batch.Trim().Length > 0) new SqlCommand(batch, az).ExecuteNonQuery();
     new SqlCommand("INSERT INTO sede (IdSede, Città, IdStato) VALUES (1, N'Roma', 1)", az).ExecuteNonQuery();
-    var add = new SqlCommand("INSERT INTO link_programma (NomeAzienda, dbname, Nserver) VALUES (@n, @d, @s)", reg);
-    add.Parameters.AddWithValue("@n", "Azienda Demo"); add.Parameters.AddWithValue("@d", "CogeDatiDemo"); add.Parameters.AddWithValue("@s", "$SERVER");
+    var add = new SqlCommand("INSERT INTO link_programma (NomeAzienda, dbname, Nserver, npw_access, npw_sql) VALUES (@n, @d, @s, @m, @m)", reg);
+    add.Parameters.AddWithValue("@n", "Azienda Demo"); add.Parameters.AddWithValue("@d", "CogeDatiDemo"); add.Parameters.AddWithValue("@s", "$SERVER"); add.Parameters.AddWithValue("@m", "npw_locale_sql.mdb");
     add.ExecuteNonQuery();
     System.Console.WriteLine("made the company Azienda Demo (CogeDatiDemo)");
 }
