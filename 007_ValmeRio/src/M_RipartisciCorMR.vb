@@ -58,6 +58,11 @@ Partial Friend Class M_RipartisciCorMR
     Public WithEvents DataGrid1 As System.Windows.Forms.DataGridView
     Public WithEvents Label21 As System.Windows.Forms.Label
 
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
     Private Sub M_RipartisciCorMR_Resize(ByVal eventSender As Object, ByVal eventArgs As System.EventArgs) Handles Me.Resize
         On Error Resume Next
 
