@@ -10,7 +10,6 @@ Partial Friend Class MovimentiFiltri_PdExtra
         ComboLingua.Visible = False
         ComboLingua.Text = Id_LinguaClient
         TraduciFormMovimentiFiltri_PdExtra()
-        NomeContabilità = "Partitadoppia"
 
         DataGrid2.Visible = True
         DataGrid1.Visible = False
@@ -150,9 +149,9 @@ Partial Friend Class MovimentiFiltri_PdExtra
         sql = "SELECT TipoAnagrafica.IdTipoAnagrafica, TipoAnagrafica.TipoAnagrafe From TipoAnagrafica ORDER BY TipoAnagrafica.TipoAnagrafe"
         CaricaCB1(DcTipo1, sql, "TipoAnagrafe", "IdTipoAnagrafica")
 
-        ' NomeContabilità was set to "Partitadoppia" above, so only currencies used on entries are
-        ' listed. The LEFT JOIN keeps a currency id even when valute has no matching row. Its
-        ' description is then null.
+        ' Only currencies used on the entries of the ledger that the opening form named
+        ' (NomeContabilità) are listed. The LEFT JOIN keeps a currency id even when valute has no
+        ' matching row. Its description is then null.
         sql = " SELECT  " & NomeContabilità & " .IdValuta, "
         sql = sql & vbCrLf & " valute.Descrizione"
         sql = sql & vbCrLf & " FROM " & NomeContabilità & "  left JOIN"
