@@ -6,8 +6,6 @@ Partial Friend Class ChiusuraPatrimoniali
     ''' ChiusuraPatrimonialiC's Command1 does with its own Estingui(1, 1).
     ''' </summary>
     Private Sub Command1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command1.Click
-        If Not DateAperte() Then Exit Sub
-
         If MsgBox(S_Sicuro, MsgBoxStyle.Question + MsgBoxStyle.YesNo) = MsgBoxResult.No Then Exit Sub
         Inizio = 0
         Fine = 0
@@ -16,6 +14,7 @@ Partial Friend Class ChiusuraPatrimoniali
         If IsNt(DataReg.Text) Or IsDate(DataReg.Text) = False Then Errore = True : MsgBox(S_WrongDate) : DataReg.Focus() : Exit Sub
 
         On Error Resume Next
+        If Not DateAperte() Then Exit Sub
         Ridimensiona()
         If IsNt(DataGrid1.Rows.Count) Then Exit Sub
         PosStart1 = DataGrid1.FirstDisplayedScrollingRowIndex
