@@ -26,7 +26,6 @@
 	Public WithEvents Button7 As System.Windows.Forms.Button
 	Public WithEvents Button8 As System.Windows.Forms.Button
 	Public WithEvents Button9 As System.Windows.Forms.Button
-	Public WithEvents Button10 As System.Windows.Forms.Button
 	Public WithEvents Command8 As System.Windows.Forms.Button
 	'Each button's Tag is the name TreatForms.ShowForm routes; its text is the title of that form.
 	<System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
@@ -39,7 +38,6 @@
 		Me.Button7 = New System.Windows.Forms.Button()
 		Me.Button8 = New System.Windows.Forms.Button()
 		Me.Button9 = New System.Windows.Forms.Button()
-		Me.Button10 = New System.Windows.Forms.Button()
 		Me.Command8 = New System.Windows.Forms.Button()
 		Me.SuspendLayout()
 		Me.Button1.SetBounds(12, 12, 240, 40)
@@ -69,12 +67,9 @@
 		Me.Button9.SetBounds(12, 204, 240, 40)
 		Me.Button9.Tag = "stati"
 		Me.Button9.Text = "Stati"
-		Me.Button10.SetBounds(264, 204, 240, 40)
-		Me.Button10.Tag = "TabelleBustePaga"
-		Me.Button10.Text = "Trattamenti Fiscali Contatti"
 		Me.Command8.SetBounds(264, 260, 240, 40)
 		Me.Command8.Text = "Chiudi il programma"
-		Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.Button1, Me.Button2, Me.Button3, Me.Button4, Me.Button5, Me.Button6, Me.Button7, Me.Button8, Me.Button9, Me.Button10, Me.Command8})
+		Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.Button1, Me.Button2, Me.Button3, Me.Button4, Me.Button5, Me.Button6, Me.Button7, Me.Button8, Me.Button9, Me.Command8})
 		Me.ClientSize = New System.Drawing.Size(516, 312)
 		Me.MaximizeBox = False
 		Me.Name = "Avvio_1"

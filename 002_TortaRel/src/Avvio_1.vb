@@ -10,7 +10,7 @@ Friend Class Avvio_1
 		Id_LinguaClient = F_Lingua("")
 	End Sub
 
-	Private Sub Apri_Form(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button1.Click, Button2.Click, Button3.Click, Button4.Click, Button5.Click, Button6.Click, Button7.Click, Button8.Click, Button9.Click, Button10.Click
+	Private Sub Apri_Form(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button1.Click, Button2.Click, Button3.Click, Button4.Click, Button5.Click, Button6.Click, Button7.Click, Button8.Click, Button9.Click
 		Dim n As String = sender.Tag
 		Me.Hide()
 		LoadForm(n, True)
