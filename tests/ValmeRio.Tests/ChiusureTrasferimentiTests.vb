@@ -32,6 +32,7 @@ Public MustInherit Class Contabilita
             For Each conto In {New Object() {210, "Fondi inviati", 1}, New Object() {200, "Trasferimenti", 2}, New Object() {220, "Prestiti a progetti", 7},
                                New Object() {230, "Trasferimenti da campo", 28}, New Object() {240, "Invii tra sedi", 32}, New Object() {250, "Introiti da donatori", 21}}
                 Azienda.Sql(db, "insert into conti (IdConto, NomeConto, ContoReport, IdChiave, IdProgetto, IdGruppoCoge, idgruppi, IdMastro, IDTipoConto) values (@p0, @p1, @p2, @p2, 10000001, 52, 'D.07', 2, 1)", conto(0), conto(1), "D.07." & CStr(conto(2)))
+                Azienda.Sql(db, "delete from TabellaContiUtiliTransfersHq where id = @p0", conto(2))
                 Azienda.Sql(db, "insert into TabellaContiUtiliTransfersHq (id, IDConto, Description) values (@p0, @p1, @p2)", conto(2), conto(0), conto(1))
             Next
             ' The views the login makes (About runs CreaTutte).
