@@ -6968,110 +6968,153 @@ GO
 -- A new company's settings rows: the forms only edit these rows, and the jobs read them by these
 -- ids. Descriptions as the code gives them (Dialog's Italian texts; DatiGenerali 9 and 15 as
 -- F_UsaPrevisionali and F_UsaCaEconomico make them, the others as 008's AggiornaDatiGenerali
--- does), accounts empty. Sp_CreaTabelle doesn't make them: the archives and branch databases it
--- builds copy them from the open company.
-INSERT INTO TabellaContiUtiliTransfersHq (id, Description) VALUES
- (1, N'F.di assegnati ai progetti'),
- (2, N'F.di ai progetti - Fondi ricevuti'),
- (3, N'Crediti per rendiconti presentati Quote Donor'),
- (4, N'Proventi Contributo Donor'),
- (5, N'Progetti - Crediti Ong per oneri anticipati'),
- (6, N'Progetti - Debiti V/Ong per oneri anticipati'),
- (7, N'F.di ai progetti - prestito a progetti'),
- (8, N'Crediti per rendiconti presentati Quote ONG'),
- (9, N'Crediti per rendiconti presentati Quote di Terzi'),
- (10, N'Chiusura C/Transitorio (Economico)'),
- (11, N'Compensazione Fondi Tra Progetti'),
- (12, N'Proventi per apporto ONG'),
- (13, N'Proventi per apporto Altri Partners'),
- (14, N'Anticipi al Personale Italia'),
- (15, N'Proventi per apporto ONG - Valorizzati'),
- (16, N'Fondi per Progetti - Apporto C/Parte'),
- (17, N'Proventi Apporto C/Parte'),
- (18, N'Proventi per progetti realizzati'),
- (19, N'Proventi per progetti realizzati e chiusi'),
- (20, N'Recupero spese dai progetti'),
- (21, N'Debiti V/ Donor - Tranche ricevute'),
- (22, N'Anticipazioni ai progetti'),
- (23, N'Fondi per Progetti - Apporto Donor'),
- (24, N'Fondi per Progetti - Apporto ONG'),
- (25, N'Fondi per Progetti - Apporto Altri Partners'),
- (26, N'Fondi per Progetti - Apporto da Privati'),
- (27, N'Anticipi agli espatriati'),
- (28, N'F.di ai progetti - Invio da loco a sede'),
- (29, N'F.di ai progetti - Ricezione in sede da loco'),
- (30, N'Fondi Progetti Propri- Debiti v/Beneficiari'),
- (31, N'Fondi Progetti Propri- Crediti per perdite Sad'),
- (32, N'F.di ai progetti - Invio da loco a loco'),
- (33, N'Debiti V/ Donor - C/app.Incassi Donor Italia (A)'),
- (34, N'Debiti V/ Donor - C/app.Incassi Donor        (D)'),
- (35, N'Debiti V/ Donor - C/app.Incassi Donor Loco   (A)'),
- (36, NULL)
+-- does; the VAT rows' as F_ContoIva reads them, the payroll rows' as LeggiTabellaBustePaga's
+-- accessors name them), accounts not set: IDConto and IDConto1 0, which the readers take as "no
+-- account" as they took a missing row (NULL would go into their Doubles and fail). Sp_CreaTabelle
+-- doesn't make them: the archives and branch databases it builds copy them from the open company.
+INSERT INTO TabellaContiUtiliTransfersHq (id, Description, IDConto, IDConto1) VALUES
+ (1, N'F.di assegnati ai progetti', 0, 0),
+ (2, N'F.di ai progetti - Fondi ricevuti', 0, 0),
+ (3, N'Crediti per rendiconti presentati Quote Donor', 0, 0),
+ (4, N'Proventi Contributo Donor', 0, 0),
+ (5, N'Progetti - Crediti Ong per oneri anticipati', 0, 0),
+ (6, N'Progetti - Debiti V/Ong per oneri anticipati', 0, 0),
+ (7, N'F.di ai progetti - prestito a progetti', 0, 0),
+ (8, N'Crediti per rendiconti presentati Quote ONG', 0, 0),
+ (9, N'Crediti per rendiconti presentati Quote di Terzi', 0, 0),
+ (10, N'Chiusura C/Transitorio (Economico)', 0, 0),
+ (11, N'Compensazione Fondi Tra Progetti', 0, 0),
+ (12, N'Proventi per apporto ONG', 0, 0),
+ (13, N'Proventi per apporto Altri Partners', 0, 0),
+ (14, N'Anticipi al Personale Italia', 0, 0),
+ (15, N'Proventi per apporto ONG - Valorizzati', 0, 0),
+ (16, N'Fondi per Progetti - Apporto C/Parte', 0, 0),
+ (17, N'Proventi Apporto C/Parte', 0, 0),
+ (18, N'Proventi per progetti realizzati', 0, 0),
+ (19, N'Proventi per progetti realizzati e chiusi', 0, 0),
+ (20, N'Recupero spese dai progetti', 0, 0),
+ (21, N'Debiti V/ Donor - Tranche ricevute', 0, 0),
+ (22, N'Anticipazioni ai progetti', 0, 0),
+ (23, N'Fondi per Progetti - Apporto Donor', 0, 0),
+ (24, N'Fondi per Progetti - Apporto ONG', 0, 0),
+ (25, N'Fondi per Progetti - Apporto Altri Partners', 0, 0),
+ (26, N'Fondi per Progetti - Apporto da Privati', 0, 0),
+ (27, N'Anticipi agli espatriati', 0, 0),
+ (28, N'F.di ai progetti - Invio da loco a sede', 0, 0),
+ (29, N'F.di ai progetti - Ricezione in sede da loco', 0, 0),
+ (30, N'Fondi Progetti Propri- Debiti v/Beneficiari', 0, 0),
+ (31, N'Fondi Progetti Propri- Crediti per perdite Sad', 0, 0),
+ (32, N'F.di ai progetti - Invio da loco a loco', 0, 0),
+ (33, N'Debiti V/ Donor - C/app.Incassi Donor Italia (A)', 0, 0),
+ (34, N'Debiti V/ Donor - C/app.Incassi Donor        (D)', 0, 0),
+ (35, N'Debiti V/ Donor - C/app.Incassi Donor Loco   (A)', 0, 0),
+ (36, NULL, 0, 0)
 GO
-INSERT INTO TabellaContiUtili (ID, Description) VALUES
- (1, N'Apertura Conti patriminiali'),
- (2, N'Chiusura Conti Economici'),
- (3, N'Utile Esercizio (Conto Economico)'),
- (4, N'Utile Esercizio (Conto Patrimoniale)'),
- (5, N'Chiusura Conti Patrimoniali'),
- (6, N'Apertura Magazzino (Conto Economico)'),
- (7, N'Crediti per progetti realizzati (Patrimoniale)'),
- (8, N'Conto Libero'),
- (9, N'Conto Libero'),
- (10, N'Conto Libero'),
- (11, N'Conto Libero'),
- (12, N'Conto Libero'),
- (13, N'Conto Libero'),
- (14, N'Conto Libero'),
- (15, N'Conto Libero'),
- (16, N'Conto transitorio'),
- (17, N'Arrotondamento'),
- (18, N'Differenza Cambio Attiva Italia'),
- (19, N'Differenza Cambio Passiva Italia'),
- (20, N'Oneri non rendicontabili'),
- (21, N'Interessi Passivi Mutui '),
- (22, N'Conto Libero'),
- (23, N'Conto Libero'),
- (24, N'Conto Libero'),
- (25, N'Interessi Passivi C/C'),
- (26, N'Fondo Rischi perdite su Cambi'),
- (27, N'Differenze Cambi Non Realizzate '),
- (28, N'Differenza Cambio Passiva Loco'),
- (29, N'Differenza Cambio Attiva Loco'),
- (30, N'Debiti V/erario Ritenute Fiscali'),
- (31, N'Donazioni Ricevute C/Economico'),
- (32, N'Quote Ong Donazioni SAD'),
- (33, N'I.R.A.P. C/Economico'),
- (34, N'I.R.A.P. C/Patrimoniale'),
- (35, N'Ritenute Fiscali in loco')
+INSERT INTO TabellaContiUtili (ID, Description, IDConto, IDConto1) VALUES
+ (1, N'Apertura Conti patriminiali', 0, 0),
+ (2, N'Chiusura Conti Economici', 0, 0),
+ (3, N'Utile Esercizio (Conto Economico)', 0, 0),
+ (4, N'Utile Esercizio (Conto Patrimoniale)', 0, 0),
+ (5, N'Chiusura Conti Patrimoniali', 0, 0),
+ (6, N'Apertura Magazzino (Conto Economico)', 0, 0),
+ (7, N'Crediti per progetti realizzati (Patrimoniale)', 0, 0),
+ (8, N'Conto Libero', 0, 0),
+ (9, N'Conto Libero', 0, 0),
+ (10, N'Conto Libero', 0, 0),
+ (11, N'Conto Libero', 0, 0),
+ (12, N'Conto Libero', 0, 0),
+ (13, N'Conto Libero', 0, 0),
+ (14, N'Conto Libero', 0, 0),
+ (15, N'Conto Libero', 0, 0),
+ (16, N'Conto transitorio', 0, 0),
+ (17, N'Arrotondamento', 0, 0),
+ (18, N'Differenza Cambio Attiva Italia', 0, 0),
+ (19, N'Differenza Cambio Passiva Italia', 0, 0),
+ (20, N'Oneri non rendicontabili', 0, 0),
+ (21, N'Interessi Passivi Mutui ', 0, 0),
+ (22, N'Conto Libero', 0, 0),
+ (23, N'Conto Libero', 0, 0),
+ (24, N'Conto Libero', 0, 0),
+ (25, N'Interessi Passivi C/C', 0, 0),
+ (26, N'Fondo Rischi perdite su Cambi', 0, 0),
+ (27, N'Differenze Cambi Non Realizzate ', 0, 0),
+ (28, N'Differenza Cambio Passiva Loco', 0, 0),
+ (29, N'Differenza Cambio Attiva Loco', 0, 0),
+ (30, N'Debiti V/erario Ritenute Fiscali', 0, 0),
+ (31, N'Donazioni Ricevute C/Economico', 0, 0),
+ (32, N'Quote Ong Donazioni SAD', 0, 0),
+ (33, N'I.R.A.P. C/Economico', 0, 0),
+ (34, N'I.R.A.P. C/Patrimoniale', 0, 0),
+ (35, N'Ritenute Fiscali in loco', 0, 0)
 GO
-INSERT INTO TabellaContiUtiliContributi (id, Description) VALUES
- (1, N'CdO Attivo: progetto da realizzare'),
- (2, N'CdO Passivo: Contributo Donor'),
- (3, N'CdO Passivo: Contributo Ong'),
- (4, N'CdO Passivo: Contributo Partners')
+INSERT INTO TabellaContiUtiliContributi (id, Description, IDConto, IDConto1) VALUES
+ (1, N'CdO Attivo: progetto da realizzare', 0, 0),
+ (2, N'CdO Passivo: Contributo Donor', 0, 0),
+ (3, N'CdO Passivo: Contributo Ong', 0, 0),
+ (4, N'CdO Passivo: Contributo Partners', 0, 0)
 GO
-INSERT INTO tipoanagrafica (IdTipoAnagrafica, TipoAnagrafe) VALUES
- (1, N'CL-Debitori'),
- (2, N'SL-Fornitore Loco'),
- (3, N'SC-Consulente'),
- (4, N'SD-Dipendente'),
- (5, N'PS-Collaboratore'),
- (6, N'DI-Donor Italia'),
- (7, N'LS-Local Staff'),
- (8, N'DP-Donatore Privato'),
- (9, N'CI-Debitori Italia'),
- (10, N'SI-Fornitori Italia'),
- (11, N'SO-Soci'),
- (12, N'VO-Volontario'),
- (13, N'BE-xxxxx'),
- (17, N'ST-Sostenitori'),
- (18, N'SP-Sponsor'),
- (19, N'ES-Personale Espatriato'),
- (20, N'DL-Donor In Loco'),
- (21, N'CH-Clienti')
+INSERT INTO tipoanagrafica (IdTipoAnagrafica, TipoAnagrafe, IDConto, idconto1) VALUES
+ (1, N'CL-Debitori', 0, 0),
+ (2, N'SL-Fornitore Loco', 0, 0),
+ (3, N'SC-Consulente', 0, 0),
+ (4, N'SD-Dipendente', 0, 0),
+ (5, N'PS-Collaboratore', 0, 0),
+ (6, N'DI-Donor Italia', 0, 0),
+ (7, N'LS-Local Staff', 0, 0),
+ (8, N'DP-Donatore Privato', 0, 0),
+ (9, N'CI-Debitori Italia', 0, 0),
+ (10, N'SI-Fornitori Italia', 0, 0),
+ (11, N'SO-Soci', 0, 0),
+ (12, N'VO-Volontario', 0, 0),
+ (13, N'BE-xxxxx', 0, 0),
+ (17, N'ST-Sostenitori', 0, 0),
+ (18, N'SP-Sponsor', 0, 0),
+ (19, N'ES-Personale Espatriato', 0, 0),
+ (20, N'DL-Donor In Loco', 0, 0),
+ (21, N'CH-Clienti', 0, 0)
 GO
-INSERT INTO IvaTabellaContiUtili (ID) VALUES (1), (2), (4)
+INSERT INTO IvaTabellaContiUtili (ID, Description, IDConto, idconto1) VALUES
+ (1, N'Conto Iva Acquisti', 0, 0),
+ (2, N'Conto Iva Vendite', 0, 0),
+ (4, N'Conto Iva Corrispettivi', 0, 0)
+GO
+INSERT INTO bustetabellacontiutili (ID, Description, IDConto, IDConto1) VALUES
+ (1, N'Conto Dipendenti', 0, 0),
+ (2, N'Conto CoCoCo', 0, 0),
+ (3, N'Conto Inps Debito Personale', 0, 0),
+ (4, N'Conto Irpef Debito Personale', 0, 0),
+ (5, N'Conto Inail Debito Personale', 0, 0),
+ (6, N'Conto Pagamenti Modello Unico', 0, 0),
+ (7, N'Conto Inps Personale Economico', 0, 0),
+ (8, N'Conto Inail Personale Economico', 0, 0),
+ (9, N'Conto Donazione - Fdo Garanzia', 0, 0),
+ (10, N'Conto Irpef Addizionale Comunale', 0, 0),
+ (11, N'Conto Irpef Addizionale Regionale', 0, 0),
+ (12, N'Conto Irpef Debito CoCoCo', 0, 0),
+ (13, N'Conto Inps Debito CoCoCo', 0, 0),
+ (14, N'Conto Inail Debito CoCoCo', 0, 0),
+ (15, N'Conto Irpef Debito Apprendisti', 0, 0),
+ (16, N'Conto Inps Economico Personale Espatriato', 0, 0),
+ (17, N'Conto Inail Economico Personale Espatriato', 0, 0),
+ (18, N'Conto Oneri Locali', 0, 0),
+ (19, N'Conto Inps Debito Personale Espatriato', 0, 0),
+ (20, N'Conto Irpef Debito Personale Espatriato', 0, 0),
+ (21, N'Conto Inail Debito Personale Espatriato', 0, 0),
+ (22, N'Conto Inps Debito Apprendisti', 0, 0),
+ (23, N'Conto Inail Debito Apprendisti', 0, 0),
+ (24, N'Conto Inps Apprendisti Economico', 0, 0),
+ (25, N'Conto Inail Apprendisti Economico', 0, 0),
+ (26, N'Conto Operai', 0, 0),
+ (27, N'Conto Inps Debito Operai', 0, 0),
+ (28, N'Conto Irpef Debito Operai', 0, 0),
+ (29, N'Conto Inail Debito Operai', 0, 0),
+ (30, N'Conto Inps Operai Economico', 0, 0),
+ (31, N'Conto Inail Operai Economico', 0, 0),
+ (32, N'Conto Inps CoCoCo', 0, 0),
+ (33, N'Conto Inail CoCoCo', 0, 0),
+ (34, N'Conto Appoggio - Note Spese', 0, 0),
+ (35, N'Conto Appoggio Espatriati e Local Staff', 0, 0),
+ (36, N'Conto Note Spese Espatriati e Local Staff', 0, 0)
 GO
 SET IDENTITY_INSERT DatiGenerali ON;
 INSERT INTO DatiGenerali (ID, Descrizione, Contatore) VALUES
@@ -7087,4 +7130,86 @@ GO
 -- The contact names that ChiusuraProgettiUltima reads back for its donor, partner and third-party
 -- boxes (CaricaValore("contatt1", "nomeesocietà", ...)); no schema builder of the parts makes it.
 CREATE VIEW contatt1 AS SELECT IdContatto, NomeSocietà AS NomeESocietà FROM contatti
+GO
+-- The e-invoices that 005's imports (ImportaFE, ImportaFEIVA_ACQ, ImportaFEIVA_VEN) and 007's bank
+-- imports (ImportaBancheRH, ImportaBancheEsito) store, and the lists of Avvio_Iva and
+-- Avvio_contabilita read: 009's CreaFattureElettroniche's table with its later columns, the badge
+-- ones of its ALTERs and those of the imports' withholding and pension fund (their work table
+-- FE_Temp's types). No schema builder a new company runs makes it.
+CREATE TABLE  FattureElettroniche(
+ IDNum int NOT NULL  IDENTITY(1,1) 
+ ,Id int NULL
+ ,IdPaese nvarchar (2)  NULL
+ ,IdCodice nvarchar (20)  NULL
+ ,FormatoTrasmissione nvarchar (10)  NULL
+ ,CodiceDestinatario nvarchar (50)  NULL
+ ,PartitaIva nvarchar (13)  NULL
+ ,CodiceFiscale nvarchar (16)  NULL
+ ,NomeSocietà nvarchar (50)  NULL
+ ,Indirizzo nvarchar (255)  NULL
+ ,CAP nvarchar (20)  NULL
+ ,Città nvarchar (50)  NULL
+ ,StatoOProvincia nvarchar (20)  NULL
+ ,Nazione nvarchar (2)  NULL
+ ,IdPaesePIVA nvarchar (2)  NULL
+ ,IdParIvaC nvarchar (20)  NULL
+ ,TipoDocumento nvarchar (4)  NULL
+ ,ISOVal nvarchar (4)  NULL
+ ,Data smalldatetime NULL
+ ,Numero nvarchar (50)  NULL
+ ,ImportoTotaleDocumento Decimal (18,2) NULL 
+ ,Causale nvarchar (250)  NULL
+ ,NumeroLinea int NULL
+ ,Descrizione nvarchar (MAX)  NULL
+ ,Quantita Decimal (18,2) NULL 
+ ,PrezzoUnitario Decimal (18,2) NULL 
+ ,PrezzoTotale Decimal (18,2) NULL 
+ ,AliquotaIVA Decimal (4,2) NULL 
+ ,QuotaIVA Decimal (18,2) NULL 
+ ,AliquotaIVAT Decimal (4,2) NULL 
+ ,ImponibileImporto Decimal (18,2) NULL 
+ ,Imposta Decimal (18,2) NULL 
+ ,EsigibilitaIVA nvarchar (5)  NULL
+ ,RiferimentoNormativo nvarchar (100)  NULL
+ ,CondizioniPagamento nvarchar (4)  NULL
+ ,ModalitaPagamento nvarchar (4)  NULL
+ ,DataScadenzaPagamento smalldatetime NULL
+ ,ImportoPagamento Decimal (18,2) NULL 
+ ,IBAN nvarchar (50)  NULL
+ ,DataTransazione smalldatetime NULL
+ ,DataReport smalldatetime NULL
+ ,NumeroFatturaIva int NULL
+ ,SezIva int NULL
+ ,NumeroTransazione int NULL
+ ,IdSede int NULL
+ ,IdContatto int NULL
+ ,IdValuta int NULL
+ ,IdProgettoRendiconto int NULL
+ ,IdProgetto int NULL
+ ,IdConto int NULL
+ ,IdGruppo int NULL
+ ,IdContoIva int NULL
+ ,IdTraiva int NULL
+ ,IdSedeComp int NULL
+ ,IdSedeAmm int NULL
+ ,IdPagamento int NULL
+ ,TipoIva nvarchar (2)  NULL
+ ,QuotaDeduzione float NULL
+ ,Deducibile bit NOT NULL  DEFAULT (1)
+ ,QuotaIvaDed Decimal (18,2) NULL 
+ ,ImpRF nvarchar (10)  NULL
+ ,RitFisc Decimal (18,2) NULL 
+ ,AlRitFisc Decimal (6,2) NULL 
+ ,CausaleRF nvarchar (10)  NULL
+ ,TipoCassa nvarchar (10)  NULL
+ ,AlCassa Decimal (6,2) NULL 
+ ,ImportoCassa Decimal (18,2) NULL 
+ ,ImponibileCassa Decimal (18,2) NULL 
+ ,AliquotaIVACassa Decimal (6,2) NULL 
+ ,RitCassa nvarchar (10)  NULL
+ ,IdContoCassa int NULL
+ ,IdContoRF int NULL
+ ,IdContattoBadge int NULL
+ ,Badge nvarchar (20)  NULL
+ )
 GO
