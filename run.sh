@@ -62,8 +62,11 @@ layout() {
     printf '%s' "$SERVER" > "$c/NomeServerLocal.txt"
     cp -n "$ROOT"/007_ValmeRio/Files/* "$c/Files/"
     cp -n "$ROOT"/007_ValmeRio/Files/{npw,prireno}_locale_sql.mdb "$c/cogedati/"
-    # 005's Creadblocale and 008's PrirenoLogon name the second print database with a capital too.
-    ln -sfn prireno_locale_sql.mdb "$c/Files/Prireno_locale_sql.mdb"; ln -sfn prireno_locale_sql.mdb "$c/cogedati/Prireno_locale_sql.mdb"
+    # 005's Creadblocale and 008's PrirenoLogon name the print databases with a capital too, as does
+    # CaricaTrainingBak.
+    for m in npw prireno; do
+        ln -sfn ${m}_locale_sql.mdb "$c/Files/${m^}_locale_sql.mdb"; ln -sfn ${m}_locale_sql.mdb "$c/cogedati/${m^}_locale_sql.mdb"
+    done
 }
 
 port_open() { (exec 3<>"/dev/tcp/127.0.0.1/$PORT") 2>/dev/null; }
