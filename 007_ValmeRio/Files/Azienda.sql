@@ -4153,7 +4153,7 @@ CREATE TABLE  partitadoppia(
  ,AValuta numeric (19, 4)  NULL
  ,DareBLoco numeric (19,2)  NULL
  ,AvereBLoco numeric (19,2)  NULL
- ,idPagamento int NULL
+ ,idPagamento int NOT NULL  DEFAULT ((1))
  ,TassoBil    Decimal (18,4)  null
  , NrRes Int NULL
 , Quantita  Decimal(12,2) NULL
