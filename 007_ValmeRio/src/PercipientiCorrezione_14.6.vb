@@ -31,7 +31,7 @@ Partial Friend Class PercipientiCorrezione_14
         If IsNt(rrcd0!DataFattura) = False Then
             DataFattura.Text = rrcd0!DataFattura
         End If
-        If (IsDate(rrcd0!DataReport)) Then
+        If (IsDate(rrcd0!DataReport.Value)) Then
             DataReport.Text = rrcd0!DataReport
         End If
         ' From here on, a missing or null header field is skipped silently and the control keeps
