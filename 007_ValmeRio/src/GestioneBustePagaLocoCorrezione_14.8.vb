@@ -27,7 +27,7 @@ Partial Friend Class GestioneBustePagaLocoCorrezione_14
     databusta.Text = rrcd1!databusta
     ' This box is set only when the stored value is a valid date. Otherwise it keeps whatever text
     ' it already had.
-    If IsDate(rrcd1!datareport) = True Then datareport.Text = rrcd1!datareport
+    If IsDate(rrcd1!datareport.Value) = True Then datareport.Text = rrcd1!datareport
 
     ' When the slip has no administrative branch, the current Sede_Passaggio is used instead.
     If IsNothing.IsNt(rrcd1!IdSedeAmm) <> True Then
