@@ -172,34 +172,34 @@ Partial Friend Class DifferenzeCambiRegistra
 		' returns.
 		If IsNt(Id_contoDiffCambioA) Then
 
-			LoadForm("Scegli_Conto", False)
 			Scegli_Conto.N_riga.Text = "18"
 			Scegli_Conto.NomeTabella.Text = "tabellacontiutili"
+			LoadForm("Scegli_Conto", False)
 			Me.Hide()
 			Exit Sub
 		End If
 		If IsNt(Id_contoDiffCambioP) Then
 
-			LoadForm("Scegli_Conto", False)
 			Scegli_Conto.N_riga.Text = "19"
 			Scegli_Conto.NomeTabella.Text = "tabellacontiutili"
+			LoadForm("Scegli_Conto", False)
 			Me.Hide()
 			Exit Sub
 		End If
 		If IsNt(Id_contoRischiCambioNReal) Then
 
-			LoadForm("Scegli_Conto", False)
 			Scegli_Conto.N_riga.Text = "27"
 			Scegli_Conto.NomeTabella.Text = "tabellacontiutili"
+			LoadForm("Scegli_Conto", False)
 			Me.Hide()
 			Exit Sub
 		End If
 
 		If IsNt(Id_contoFdoRischiCambioP) Then
 
-			LoadForm("Scegli_Conto", False)
 			Scegli_Conto.N_riga.Text = "26"
 			Scegli_Conto.NomeTabella.Text = "tabellacontiutili"
+			LoadForm("Scegli_Conto", False)
 			Me.Hide()
 			Exit Sub
 		End If
@@ -207,17 +207,17 @@ Partial Friend Class DifferenzeCambiRegistra
 
 		If IsNt(Id_contoSpravvRischiCambioA) Then
 
-			LoadForm("Scegli_Conto", False)
 			Scegli_Conto.N_riga.Text = "29"
 			Scegli_Conto.NomeTabella.Text = "tabellacontiutili"
+			LoadForm("Scegli_Conto", False)
 			Me.Hide()
 			Exit Sub
 		End If
 		If IsNt(Id_contoSpravvRischiCambioP) Then
 
-			LoadForm("Scegli_Conto", False)
 			Scegli_Conto.N_riga.Text = "28"
 			Scegli_Conto.NomeTabella.Text = "tabellacontiutili"
+			LoadForm("Scegli_Conto", False)
 			Me.Hide()
 			Exit Sub
 		End If
