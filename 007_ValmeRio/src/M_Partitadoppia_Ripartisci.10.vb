@@ -44,8 +44,8 @@ Partial Friend Class M_Partitadoppia_Ripartisci
 					Else
 						rrcd4.Fields("importodepositi").Value = 0
 						rrcd4.Fields("importoprelievi").Value = queEuro
-						rrcd4.Fields("europrelievi").Value = F_CambioInforEuro(rrcd4.Fields("importoprelievi").Value, rrcd4.Fields("DataReport").Value, ValutaOrigine.Text)
-						rrcd4.Fields("eurodepositi").Value = F_CambioInforEuro(rrcd4.Fields("importodepositi").Value, rrcd4.Fields("DataReport").Value, ValutaOrigine.Text)
+						rrcd4.Fields("europrelievi").Value = F_CambioInforEuro((rrcd4.Fields("importoprelievi").Value), rrcd4.Fields("DataReport").Value, ValutaOrigine.Text)
+						rrcd4.Fields("eurodepositi").Value = F_CambioInforEuro((rrcd4.Fields("importodepositi").Value), rrcd4.Fields("DataReport").Value, ValutaOrigine.Text)
 					End If
 				Else
 					If IsNt(DareOrigine.Text) = False Then
@@ -58,8 +58,8 @@ Partial Friend Class M_Partitadoppia_Ripartisci
 						Else
 							rrcd4.Fields("importodepositi").Value = queEuro
 							rrcd4.Fields("importoprelievi").Value = 0
-							rrcd4.Fields("europrelievi").Value = F_CambioInforEuro(rrcd4.Fields("importoprelievi").Value, rrcd4.Fields("DataReport").Value, ValutaOrigine.Text)
-							rrcd4.Fields("eurodepositi").Value = F_CambioInforEuro(rrcd4.Fields("importodepositi").Value, rrcd4.Fields("DataReport").Value, ValutaOrigine.Text)
+							rrcd4.Fields("europrelievi").Value = F_CambioInforEuro((rrcd4.Fields("importoprelievi").Value), rrcd4.Fields("DataReport").Value, ValutaOrigine.Text)
+							rrcd4.Fields("eurodepositi").Value = F_CambioInforEuro((rrcd4.Fields("importodepositi").Value), rrcd4.Fields("DataReport").Value, ValutaOrigine.Text)
 						End If
 					End If
 				End If
@@ -151,8 +151,8 @@ Partial Friend Class M_Partitadoppia_Ripartisci
 					Else
 						rrcd4.Fields("importodepositi").Value = queEuro
 						rrcd4.Fields("importoprelievi").Value = 0
-						rrcd4.Fields("europrelievi").Value = F_CambioInforEuro(rrcd4.Fields("importoprelievi").Value, rrcd4.Fields("DataReport").Value, ValutaOrigine.Text)
-						rrcd4.Fields("eurodepositi").Value = F_CambioInforEuro(rrcd4.Fields("importodepositi").Value, rrcd4.Fields("DataReport").Value, ValutaOrigine.Text)
+						rrcd4.Fields("europrelievi").Value = F_CambioInforEuro((rrcd4.Fields("importoprelievi").Value), rrcd4.Fields("DataReport").Value, ValutaOrigine.Text)
+						rrcd4.Fields("eurodepositi").Value = F_CambioInforEuro((rrcd4.Fields("importodepositi").Value), rrcd4.Fields("DataReport").Value, ValutaOrigine.Text)
 					End If
 				Else
 					If IsNt(DareOrigine.Text) = False Then
@@ -165,8 +165,8 @@ Partial Friend Class M_Partitadoppia_Ripartisci
 						Else
 							rrcd4.Fields("importodepositi").Value = 0
 							rrcd4.Fields("importoprelievi").Value = rrcd0.Fields("eurodepositi").Value
-							rrcd4.Fields("europrelievi").Value = F_CambioInforEuro(rrcd4.Fields("importoprelievi").Value, rrcd4.Fields("DataReport").Value, ValutaOrigine.Text)
-							rrcd4.Fields("eurodepositi").Value = F_CambioInforEuro(rrcd4.Fields("importodepositi").Value, rrcd4.Fields("DataReport").Value, ValutaOrigine.Text)
+							rrcd4.Fields("europrelievi").Value = F_CambioInforEuro((rrcd4.Fields("importoprelievi").Value), rrcd4.Fields("DataReport").Value, ValutaOrigine.Text)
+							rrcd4.Fields("eurodepositi").Value = F_CambioInforEuro((rrcd4.Fields("importodepositi").Value), rrcd4.Fields("DataReport").Value, ValutaOrigine.Text)
 						End If
 					End If
 				End If

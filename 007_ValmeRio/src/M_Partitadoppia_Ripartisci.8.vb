@@ -108,8 +108,8 @@ Partial Friend Class M_Partitadoppia_Ripartisci
                 rrcd4.Fields("importoprelievi").Value = 0
                 ' The zero side also goes through the conversion, so both euro columns come from
                 ' the same rate and date.
-                rrcd4.Fields("europrelievi").Value = F_CambioInforEuro(rrcd4.Fields("importoprelievi").Value, DatareportOrigine.Text, ValutaOrigine.Text)
-                rrcd4.Fields("eurodepositi").Value = F_CambioInforEuro(rrcd4.Fields("importodepositi").Value, DatareportOrigine.Text, ValutaOrigine.Text)
+                rrcd4.Fields("europrelievi").Value = F_CambioInforEuro((rrcd4.Fields("importoprelievi").Value), DatareportOrigine.Text, ValutaOrigine.Text)
+                rrcd4.Fields("eurodepositi").Value = F_CambioInforEuro((rrcd4.Fields("importodepositi").Value), DatareportOrigine.Text, ValutaOrigine.Text)
             End If
 
         ElseIf Not IsNt(DareOrigine.Text) Then
@@ -122,9 +122,9 @@ Partial Friend Class M_Partitadoppia_Ripartisci
             Else
                 rrcd4.Fields("importodepositi").Value = 0
                 rrcd4.Fields("importoprelievi").Value = DareOrigine.Text
-                rrcd4.Fields("europrelievi").Value = F_CambioInforEuro(rrcd4.Fields("importoprelievi").Value, rrcd4.Fields("DataReport").Value, ValutaOrigine.Text)
+                rrcd4.Fields("europrelievi").Value = F_CambioInforEuro((rrcd4.Fields("importoprelievi").Value), rrcd4.Fields("DataReport").Value, ValutaOrigine.Text)
 
-                rrcd4.Fields("eurodepositi").Value = F_CambioInforEuro(rrcd4.Fields("importodepositi").Value, rrcd4.Fields("DataReport").Value, ValutaOrigine.Text)
+                rrcd4.Fields("eurodepositi").Value = F_CambioInforEuro((rrcd4.Fields("importodepositi").Value), rrcd4.Fields("DataReport").Value, ValutaOrigine.Text)
 
             End If
         Else
@@ -238,8 +238,8 @@ Partial Friend Class M_Partitadoppia_Ripartisci
                 rrcd4.Fields("importodepositi").Value = 0
 
                 rrcd4.Fields("importoprelievi").Value = AvereOrigine.Text
-                rrcd4.Fields("europrelievi").Value = F_CambioInforEuro(rrcd4.Fields("importoprelievi").Value, DatareportOrigine.Text, ValutaOrigine.Text)
-                rrcd4.Fields("eurodepositi").Value = F_CambioInforEuro(rrcd4.Fields("importodepositi").Value, DatareportOrigine.Text, ValutaOrigine.Text)
+                rrcd4.Fields("europrelievi").Value = F_CambioInforEuro((rrcd4.Fields("importoprelievi").Value), DatareportOrigine.Text, ValutaOrigine.Text)
+                rrcd4.Fields("eurodepositi").Value = F_CambioInforEuro((rrcd4.Fields("importodepositi").Value), DatareportOrigine.Text, ValutaOrigine.Text)
             End If
         ElseIf Not IsNt(DareOrigine.Text) Then
             If C_ValutaOrigine = 1001 Then
@@ -250,8 +250,8 @@ Partial Friend Class M_Partitadoppia_Ripartisci
             Else
                 rrcd4.Fields("importodepositi").Value = DareOrigine.Text
                 rrcd4.Fields("importoprelievi").Value = 0
-                rrcd4.Fields("europrelievi").Value = F_CambioInforEuro(rrcd4.Fields("importoprelievi").Value, DatareportOrigine.Text, ValutaOrigine.Text)
-                rrcd4.Fields("eurodepositi").Value = F_CambioInforEuro(rrcd4.Fields("importodepositi").Value, DatareportOrigine.Text, ValutaOrigine.Text)
+                rrcd4.Fields("europrelievi").Value = F_CambioInforEuro((rrcd4.Fields("importoprelievi").Value), DatareportOrigine.Text, ValutaOrigine.Text)
+                rrcd4.Fields("eurodepositi").Value = F_CambioInforEuro((rrcd4.Fields("importodepositi").Value), DatareportOrigine.Text, ValutaOrigine.Text)
             End If
         End If
 

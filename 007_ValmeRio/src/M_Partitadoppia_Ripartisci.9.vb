@@ -34,8 +34,8 @@ Partial Friend Class M_Partitadoppia_Ripartisci
                 rrcd4("importoprelievi").Value = rrcd0("eurodepositi").Value
                 ' For currencies other than 1001, the source amount is kept as the currency amount
                 ' and converted to euro at the DataReport date.
-                rrcd4("europrelievi").Value = F_CambioInforEuro(rrcd4("importoprelievi").Value, rrcd4("DataReport").Value, ValutaOrigine.Text)
-                rrcd4("eurodepositi").Value = F_CambioInforEuro(rrcd4("importodepositi").Value, rrcd4("DataReport").Value, ValutaOrigine.Text)
+                rrcd4("europrelievi").Value = F_CambioInforEuro((rrcd4("importoprelievi").Value), rrcd4("DataReport").Value, ValutaOrigine.Text)
+                rrcd4("eurodepositi").Value = F_CambioInforEuro((rrcd4("importodepositi").Value), rrcd4("DataReport").Value, ValutaOrigine.Text)
             End If
 
         ElseIf Not IsNothing.IsNt(DareOrigine.Text) Then
@@ -47,8 +47,8 @@ Partial Friend Class M_Partitadoppia_Ripartisci
             Else
                 rrcd4("importodepositi").Value = rrcd0("eurodepositi").Value
                 rrcd4("importoprelievi").Value = 0
-                rrcd4("europrelievi").Value = F_CambioInforEuro(rrcd4("importoprelievi").Value, rrcd4("DataReport").Value, ValutaOrigine.Text)
-                rrcd4("eurodepositi").Value = F_CambioInforEuro(rrcd4("importodepositi").Value, rrcd4("DataReport").Value, ValutaOrigine.Text)
+                rrcd4("europrelievi").Value = F_CambioInforEuro((rrcd4("importoprelievi").Value), rrcd4("DataReport").Value, ValutaOrigine.Text)
+                rrcd4("eurodepositi").Value = F_CambioInforEuro((rrcd4("importodepositi").Value), rrcd4("DataReport").Value, ValutaOrigine.Text)
             End If
         End If
         ' abbiamo depositi o prelievi
@@ -119,8 +119,8 @@ Partial Friend Class M_Partitadoppia_Ripartisci
             Else
                 rrcd4("importodepositi").Value = rrcd0("eurodepositi").Value
                 rrcd4("importoprelievi").Value = 0
-                rrcd4("europrelievi").Value = F_CambioInforEuro(rrcd4("importoprelievi").Value, rrcd4("DataReport").Value, ValutaOrigine.Text)
-                rrcd4("eurodepositi").Value = F_CambioInforEuro(rrcd4("importodepositi").Value, rrcd4("DataReport").Value, ValutaOrigine.Text)
+                rrcd4("europrelievi").Value = F_CambioInforEuro((rrcd4("importoprelievi").Value), rrcd4("DataReport").Value, ValutaOrigine.Text)
+                rrcd4("eurodepositi").Value = F_CambioInforEuro((rrcd4("importodepositi").Value), rrcd4("DataReport").Value, ValutaOrigine.Text)
 
             End If
 
@@ -135,8 +135,8 @@ Partial Friend Class M_Partitadoppia_Ripartisci
                 rrcd4("importodepositi").Value = 0
                 rrcd4("importoprelievi").Value = rrcd0("eurodepositi").Value
 
-                rrcd4("europrelievi").Value = F_CambioInforEuro(rrcd4("importoprelievi").Value, rrcd4("DataReport").Value, ValutaOrigine.Text)
-                rrcd4("eurodepositi").Value = F_CambioInforEuro(rrcd4("importodepositi").Value, rrcd4("DataReport").Value, ValutaOrigine.Text)
+                rrcd4("europrelievi").Value = F_CambioInforEuro((rrcd4("importoprelievi").Value), rrcd4("DataReport").Value, ValutaOrigine.Text)
+                rrcd4("eurodepositi").Value = F_CambioInforEuro((rrcd4("importodepositi").Value), rrcd4("DataReport").Value, ValutaOrigine.Text)
             End If
 
         End If
