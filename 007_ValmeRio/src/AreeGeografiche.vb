@@ -197,7 +197,7 @@ Friend Class AreeGeografiche
             TblInput = "Select Max(idareageo) as idareageo from AreeGeografiche "
             rrcd1.Open(TblInput, ModuliUniversali.cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
             If Not rrcd1.EOF Then
-                C_Area = rrcd1.Fields("idareageo").Value
+                C_Area = Val(rrcd1.Fields("idareageo").Value & "")
                 C_Area = C_Area + 1
             End If
 
