@@ -118,8 +118,8 @@ Friend Class MovimentiContoDR_14
         sql = Sql & vbCrLf & " set idsedeamm =" & C_SedeAmm_Nuova
         sql = Sql & vbCrLf & " where "
         sql = Sql & vbCrLf & " EXISTS (SELECT numeroTransazione from TempMov" & NomePc & ""
-        sql = Sql & vbCrLf & " Where  numerotransazione = bustetesta.NumeroTransazione"
-        sql = Sql & vbCrLf & " and  idsede= bustetesta.idsedelocale"
+        sql = Sql & vbCrLf & " Where  numerotransazione = BustePaga2024.NumeroTransazione"
+        sql = Sql & vbCrLf & " and  idsede= BustePaga2024.IdSede"
         sql = Sql & vbCrLf & " and  Sel=1)"
         EseguiSqlComm((sql))
 
