@@ -128,8 +128,8 @@ Err_F:
     ''' <summary>
     ''' Builds a filter clause for contatti from every tipoanagrafica row tied to the account. For
     ''' example, rows 3 and 5 give " where (contatti.idtipoanagrafica = 3 or
-    ''' contatti.idtipoanagrafica = 5) AND NOT Chiuso = 1". When IsNt(C_Conto) is true it returns ""
-    ''' without the suffix.
+    ''' contatti.idtipoanagrafica = 5) AND NOT Chiuso = 1". When IsNt(C_Conto) is true, or no row
+    ''' uses the account, it returns "" without the suffix.
     ''' </summary>
     Public Function F_IdTipo(ByRef C_Conto As Object) As String
         Dim Rs As ADODB.Recordset
@@ -150,7 +150,7 @@ Err_F:
         End With
         ' Closes the parenthesis opened with the first row and adds the Chiuso condition to the
         ' whole OR group.
-        F_IdTipo = F_IdTipo & ") AND NOT Chiuso = 1"
+        If F_IdTipo > "" Then F_IdTipo = F_IdTipo & ") AND NOT Chiuso = 1"
     End Function
     Public Function F_IdMastro(ByRef C_Conto As Integer) As Integer
         Dim Rs As ADODB.Recordset
