@@ -227,7 +227,7 @@ Errore_Import:
             Exit Sub
 
         End If
-        rrcd1.Close() : rrcd1 = Nothing
+        rrcd1.Close() : rrcd1 = New Recordset
         cn_temp.Close()
 
         ' The delete comes before the insert so this state's rows are not doubled. The delete runs

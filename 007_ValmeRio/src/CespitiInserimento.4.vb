@@ -159,8 +159,7 @@ Partial Class CespitiInserimento
 
         'chiusura Record Set
         rrcd1.Close()
-        ' After this rrcd1 is Nothing, so a later Open needs a new recordset instance.
-        rrcd1 = Nothing
+        rrcd1 = New Recordset
 
         ' Excel is shown while the sheet is filled and hidden again once the record has been
         ' written.

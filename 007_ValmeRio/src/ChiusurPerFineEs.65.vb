@@ -130,7 +130,7 @@ Partial Friend Class ChiusurPerFineEs
             rrcd1(0).Value = S_qta
             rrcd1.Update()
             rrcd1.Close()
-            rrcd1 = Nothing
+            rrcd1 = New Recordset
 
             ' Saldo is recomputed after every saved amount, because both Ctrl+Z flagging and
             ' Button16 registration require Saldo = 0.
@@ -151,7 +151,7 @@ Partial Friend Class ChiusurPerFineEs
             rrcd1(0).Value = S_qta
             rrcd1.Update()
             rrcd1.Close()
-            rrcd1 = Nothing
+            rrcd1 = New Recordset
 
             rrcd1 = New Recordset
             sql = "Select QuotaOng, QuotaTerzi" & " from Progetti"
@@ -165,7 +165,7 @@ Partial Friend Class ChiusurPerFineEs
             rrcd1("QuotaOng").Value = S_qta
             rrcd1.Update()
             rrcd1.Close()
-            rrcd1 = Nothing
+            rrcd1 = New Recordset
 
             AggiornaSaldiChiusuraEvdarex()
 
@@ -183,7 +183,7 @@ Partial Friend Class ChiusurPerFineEs
             rrcd1(0).Value = S_qta
             rrcd1.Update()
             rrcd1.Close()
-            rrcd1 = Nothing
+            rrcd1 = New Recordset
 
             rrcd1 = New Recordset
             sql = "Select  " & NomeColonna & " from ChiusuraFE" & NomePc & ""
@@ -192,7 +192,7 @@ Partial Friend Class ChiusurPerFineEs
             rrcd1(0).Value = S_qta
             rrcd1.Update()
             rrcd1.Close()
-            rrcd1 = Nothing
+            rrcd1 = New Recordset
 
             AggiornaSaldiChiusuraEvdarex()
 

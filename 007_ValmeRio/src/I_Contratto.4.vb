@@ -906,7 +906,7 @@ Partial Class I_Contratto
 
         ' Closed only after the last pair, because every block appends to this one recordset.
         rrcd4.Close()
-        rrcd4 = Nothing
+        rrcd4 = New Recordset
 
         ' Runs once for the whole posting, with the transaction number and the global site.
         Call P_AggiornaLoco(nRec, Id_SedeGlobale)

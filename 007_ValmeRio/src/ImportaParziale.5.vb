@@ -48,7 +48,7 @@ Partial Class ImportaParziale
             rrcd0.MoveNext()
         Loop
         rrcd0.Close()
-        rrcd0 = Nothing
+        rrcd0 = New ADODB.Recordset
         cn_Synchro.Close()
         Exit Sub
 ' Any failing statement, such as a site row missing locally, is skipped and the loop goes on with

@@ -92,7 +92,7 @@ Partial Module Per_ExcelBudget
             rrcd1.MoveNext()
         End While
         rrcd1.Close()
-        rrcd1 = Nothing
+        rrcd1 = New ADODB.Recordset
         Exit Sub
 errore:
         MsgBox(Err.Description)
