@@ -7,7 +7,7 @@ Partial Friend Class ChiusuraPatrimonialiCAuto
 	''' splits balances into debit and credit, then deletes or flags rows that need no closing
 	''' entry.
 	''' </summary>
-	Private Sub CaricaChiusureNew()
+	Private Sub Inizializza()
 		
 		'*******************************************************
 		'*( Questa routine estrae i conti che hanno movimenti fino ad una determinata
