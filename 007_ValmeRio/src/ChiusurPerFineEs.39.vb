@@ -388,6 +388,12 @@ PROSEGUI1:
 PROSEGUI:
         sql = "CREATE TABLE [" & NomeTabellaUFC & "] ("
         sql = sql & vbCrLf & "  [IdTransazione] [int] IDENTITY (1,1) Not NULL "
+        sql = sql & vbCrLf & " ,  [Debiti] [Decimal] (18,2)  NULL "
+        sql = sql & vbCrLf & " ,  [DebitiE] [Decimal] (18,2)  NULL "
+        sql = sql & vbCrLf & " ,  [Crediti] [Decimal] (18,2)  NULL "
+        sql = sql & vbCrLf & " ,  [CreditiE] [Decimal] (18,2)  NULL "
+        sql = sql & vbCrLf & " ,  [TassoC] [Decimal] (18,4)  NULL "
+        sql = sql & vbCrLf & " ,  [TassoRif] [Decimal] (18,4)  NULL "
         ' Amounts are stored with 2 decimals, matching the grid format.
         sql = sql & vbCrLf & " ,  [OneriDiffCambio] [Decimal] (18,2)  NULL "
         sql = sql & vbCrLf & " ,  [ProventiDiffCambio] [Decimal] (18,2)  NULL "
