@@ -380,7 +380,7 @@ RiprovaProgressivo:
                 End If
                 If Deducibile Then
                     ' A share of exactly 100 gives one VAT line for the whole Imposta on the
-                    ' F_IvaAcuisti account. Any other share with Deducibile set splits the tax
+                    ' F_IvaVendite account. Any other share with Deducibile set splits the tax
                     ' into two lines.
                     If QuotaDeduzione = 100 Then
                         rrcd4.AddNew()
@@ -409,7 +409,7 @@ RiprovaProgressivo:
                         rrcd4.Fields("QuotaDeduzione").Value = QuotaDeduzione
                         rrcd4.Fields("TraIva").Value = Tipo_Iva()
                         rrcd4.Fields("idContatto").Value = 0
-                        rrcd4.Fields("idconto").Value = F_IvaAcuisti()
+                        rrcd4.Fields("idconto").Value = F_IvaVendite()
                         rrcd4.Fields("idGruppo").Value = Conto_Collegato(rrcd4.Fields("idconto").Value)
                         rrcd4.Fields("idprogetto").Value = Progetto_Collegato(rrcd4.Fields("idconto").Value)
                         If F_UsaBadge(rrcd4.Fields("idconto").Value) Then
