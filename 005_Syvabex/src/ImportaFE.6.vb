@@ -44,7 +44,7 @@ Partial Public Class ImportaFE
         If IsNt(C_NomeSocietà) Then C_NomeSocietà = C_NomeCognome
         If IsNt(C_Contatto) Then
             Stringa = Apostrofo(C_NomeSocietà)
-            C_Contatto = CaricaValore("Contatti", "IdContatto", "NomeSocietà", Stringa)
+            C_Contatto = CaricaLikeStr("Contatti", "IdContatto", "NomeSocietà", Stringa)
         End If
         ' Back to jumping to L0; only the lookups above were allowed to fail silently.
         On Error GoTo L0
