@@ -57,7 +57,6 @@ Errore:
             cn_Synchro.Close()
             MsgBox("Non è possibile importare da questo DataBase!!!!" & vbCr & "Sede non nota")
             Me.Close()
-            Me.Visible = True
             Exit Sub
         End If
 
@@ -74,7 +73,6 @@ Errore:
                 cn_Synchro.Close()
                 MsgBox("Non è possibile importare da questo DataBase!!!!" & vbCr & "Aggiornare le Budget Lines")
                 Me.Close()
-                Me.Visible = True
                 Exit Sub
             End If
             rrcd.Close()
@@ -95,7 +93,6 @@ Errore:
             cn_Synchro.Close()
             MsgBox("Non è possibile importare da questo DataBase!!!!")
             Me.Close()
-            Me.Visible = True
             Exit Sub
         End If
         ' A coordinating office importing another office's data needs that office listed in its
@@ -113,7 +110,6 @@ Errore:
                     cn_Synchro.Close()
                     MsgBox("Non è possibile importare da questo DataBase!!!!")
                     Me.Close()
-                    Me.Visible = True
                     Exit Sub
                 End If
                 rrcd.Close()
@@ -129,7 +125,6 @@ Errore:
                     cn_Synchro.Close()
                     MsgBox("Non è possibile importare da questo DataBase!!!!")
                     Me.Close()
-                    Me.Visible = True
                     Exit Sub
                 End If
                 rrcd.Close()
