@@ -1081,6 +1081,8 @@ L3:
 
         Sconnect = ConnTempServerRemoto
 
+        On Error Resume Next
+        cn.Close()
         On Error GoTo L0
         cn.Open(Sconnect)
         cn.Close()
