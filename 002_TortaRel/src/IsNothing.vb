@@ -216,7 +216,7 @@ Module IsNothing
         On Error GoTo AssignErr
         Dim x As String
 
-        x = VarToTest.ToString
+        x = VarToTest.Text
         ' Text that reads as a valid date counts as filled in at once, before the zero-date
         ' patterns below are tested.
         If IsDate(x) Then
