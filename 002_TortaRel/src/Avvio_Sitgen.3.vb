@@ -269,7 +269,7 @@ Partial Public Class Avvio_Sitgen
          DCBItems3.Enabled = True
          ' The account is taken only when the row already has a name; otherwise C_Conto keeps its
          ' earlier value.
-         If DataGrid11.Rows(DataGrid11.CurrentRow.Index).Cells("NomeConto").Value > "" Then
+         If DataGrid11.Rows(DataGrid11.CurrentRow.Index).Cells("NomeConto").Value & "" > "" Then
             DCBItems3.Text = DataGrid11.Rows(DataGrid11.CurrentRow.Index).Cells("NomeConto").Value
             C_Conto = DataGrid11.Rows(DataGrid11.CurrentRow.Index).Cells("idconto").Value
          End If

@@ -59,7 +59,7 @@ Partial Public Class Avvio_Sitgen
         Me.DCBitems4.Enabled = True
         Me.id_tabella = DataGridPersonale.Rows(DataGridPersonale.CurrentRow.Index).Cells(0).Value
         ' Cell 2 holds the account's display text and cell 4 its id.
-        If DataGridPersonale.Rows(DataGridPersonale.CurrentRow.Index).Cells(2).Value > "" Then
+        If DataGridPersonale.Rows(DataGridPersonale.CurrentRow.Index).Cells(2).Value & "" > "" Then
             DCBitems4.Text = DataGridPersonale.Rows(DataGridPersonale.CurrentRow.Index).Cells(2).Value
             C_Conto = DataGridPersonale.Rows(DataGridPersonale.CurrentRow.Index).Cells(4).Value
 
