@@ -436,7 +436,7 @@ Public Class Login
             About.Visible = True
             Exit Sub
         End If
-        If (e.Shift = 2 And e.KeyCode = Keys.D) Then
+        If (e.Control And e.KeyCode = Keys.D) Then
             If MsgBox("Vuoi cancellare " & txtNomeUtente.Text & "?", MsgBoxStyle.YesNo) = MsgBoxResult.No Then
                 Exit Sub
             End If
