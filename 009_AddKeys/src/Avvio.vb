@@ -61,6 +61,7 @@ Friend Class Avvio
             On Error GoTo errori
 
             cn.Open(S_C_sql)
+            IdSedeGlobal()
 
             Esegui()
 

@@ -16,7 +16,7 @@ Public Class AddKeysTests
     End Function
 
     ''' <summary>Starts the program from the working folder and waits for it to end on its own.</summary>
-    Private Shared Sub Avvia()
+    Friend Shared Sub Avvia()
         Dim info As New ProcessStartInfo("mono", """" & GetType(Avvio).Assembly.Location & """") With {.UseShellExecute = False}
         Using p = Process.Start(info)
             If Not p.WaitForExit(300000) Then p.Kill() : p.WaitForExit()

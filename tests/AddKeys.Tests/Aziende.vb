@@ -3,8 +3,8 @@ Imports ADODB
 ''' <summary>
 ''' Company databases for the tests, made as the suite makes them: the registry by 009's own
 ''' CreaDBTemp, the database by CREATE DATABASE as 008's CreaDbSql.CreaDB sends it, its Acquisti
-''' and Transfershq tables by the statements of 007's CreaTabelle_14, and the row in
-''' cogedatiazienda.link_programma.
+''' and Transfershq tables by the statements of 007's CreaTabelle_14, its head office (sede), and
+''' the row in cogedatiazienda.link_programma.
 ''' </summary>
 Friend Module Aziende
     ''' <summary>The keys that AggiungiClustered gives Acquisti, by column name.</summary>
@@ -24,6 +24,8 @@ Friend Module Aziende
         c.Open(ConnServer & "DATABase=" & nome)
         c.Execute(Acquisti)
         c.Execute(Transfershq)
+        c.Execute("CREATE TABLE sede (IdSede int NULL, Città nvarchar(50) NULL, IdStato int NULL)")
+        c.Execute("INSERT INTO sede (IdSede, Città, IdStato) VALUES (1, 'Roma', 1)")
         For Each s In altre
             c.Execute(s)
         Next
