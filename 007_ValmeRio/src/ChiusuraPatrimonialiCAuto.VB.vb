@@ -411,6 +411,8 @@ Partial Friend Class ChiusuraPatrimonialiCAuto
 		EseguiSqlComm(sql)
 
 		Me.Cursor = System.Windows.Forms.Cursors.Default
+		CalcolaTotali()
+		Ridimensiona()
 		
 		' Keeps normal completion from falling into the error handler.
 		Exit Sub

@@ -80,6 +80,8 @@ Public Class SvisteVarieTests
         Clic(f, "Command9")
         Dim r = Azienda.Sql(db, "select idprogettorendiconto, eurodepositi from [ChiusuraAutoOng" & CStr(Azienda.Campo("ApriDbSede", "NomePc")) & "] where idconto = 440 order by idprogettorendiconto")
         Assert.Equal({"10000001:200", "10000002:500"}, r.Rows.Cast(Of DataRow).Select(Function(x) x(0) & ":" & CDec(x(1)).ToString("0")))
+        ' The grid shows them.
+        Assert.Equal(2, CType(Controllo(f, "DataGrid1"), DataGridView).Rows.Cast(Of DataGridViewRow).Count(Function(x) CStr(x.Cells("contoreport").Value) = "C.IV.2.440"))
     End Sub
 
     ''' <summary>Year-end closing (ChiusurPerFineEs), exchange-difference funds' page: Button22 clears the
