@@ -63,7 +63,7 @@ Partial Friend Class PagamentiEmissione2
 
                 ' There is no WHERE, so every row of the table gets the code, and EnteCBI is
                 ' always set to 'CBI'. Quotes are doubled to keep the SQL literal closed.
-                sql = " UPDATE  DatiAzenda SET IdentificativoCBI ='" & Replace(Stringa, "'", "''") & "', EnteCBI = 'CBI'"
+                sql = " UPDATE  DatiAzienda SET IdentificativoCBI ='" & Replace(Stringa, "'", "''") & "', EnteCBI = 'CBI'"
                 cn.Execute(sql)
 
             End If

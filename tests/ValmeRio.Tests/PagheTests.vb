@@ -29,6 +29,26 @@ Public Class PagheTests
         Assert.True(Azienda.Visibile("PagamentiEmissione"))
     End Sub
 
+    ''' <summary>A batch picked in PagamentiDistintaModifica (Scadenziario Command14, double-click,
+    ''' Command2) opens PagamentiEmissione2; the CBI code typed in its box (Enter) is kept in the
+    ''' company's data.</summary>
+    <Fact>
+    Public Sub DistintaMemorizzaIlCodiceCbi()
+        Azienda.Campo("AbilitazioneUtente", "AB_EmettiPagamenti") = True
+        Azienda.Sql(Ditta.Db, "insert into datiazienda (Nome) values (@p0)", "Ditta Prova")
+        Azienda.Sql(Ditta.Db, "insert into FornitoriEmettiPagamenti (NumeroDistinta, IDBanca, IdValuta, ImportoPagamento, Pagato, Presentata) values (7, 100, 1001, 50, 0, 0)")
+        Clic(Apri("Avvio_Scadenziario"), "Command14")
+        Dim d = Azienda.Maschera("PagamentiDistintaModifica")
+        Dim g = CType(Controllo(d, "DataGrid1"), DataGridView)
+        g.CurrentCell = g.Rows(0).Cells("NumeroDistinta")
+        Azienda.Evento(g, "OnDoubleClick", EventArgs.Empty)
+        Clic(d, "Command2")
+        Dim cbi = CType(Controllo(Azienda.Maschera("PagamentiEmissione2"), "C_CBI"), TextBox)
+        cbi.Text = "CBI0002"
+        Assert.Empty(Azienda.ModaliChiuse(Sub() Azienda.Evento(cbi, "OnKeyPress", New KeyPressEventArgs(ChrW(13)))))
+        Assert.Equal("CBI0002", CStr(Azienda.Sql(Ditta.Db, "select IdentificativoCBI from datiazienda").Rows(0)(0)))
+    End Sub
+
     <Fact>
     Public Sub CespiteDataTransazioneDopoLaChiusura()
         Dim f = Apri("CespitiInserimento")
