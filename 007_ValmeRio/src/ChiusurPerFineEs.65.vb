@@ -151,7 +151,7 @@ Partial Friend Class ChiusurPerFineEs
             rrcd1(0).Value = S_qta
             rrcd1.Update()
             rrcd1.Close()
-            rrcd1 = New Recordset
+            rrcd1 = Nothing
 
             rrcd1 = New Recordset
             sql = "Select QuotaOng, QuotaTerzi" & " from Progetti"
@@ -183,7 +183,7 @@ Partial Friend Class ChiusurPerFineEs
             rrcd1(0).Value = S_qta
             rrcd1.Update()
             rrcd1.Close()
-            rrcd1 = New Recordset
+            rrcd1 = Nothing
 
             rrcd1 = New Recordset
             sql = "Select  " & NomeColonna & " from ChiusuraFE" & NomePc & ""
