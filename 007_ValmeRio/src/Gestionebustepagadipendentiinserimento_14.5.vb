@@ -2,7 +2,7 @@ Imports ADODB
 
 Partial Friend Class Gestionebustepagadipendentiinserimento_14
     Inherits System.Windows.Forms.Form
-    Private Sub Gestionebustepagadipendentiinserimento_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub Gestionebustepagadipendentiinserimento_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
         TraduciFormGestionebustepagadipendentiinserimento()
         Errore_Dati = False
         sql = "SELECT  "
