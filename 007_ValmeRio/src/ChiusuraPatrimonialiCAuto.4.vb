@@ -545,7 +545,7 @@ On Error Resume Next
         PosStart1 = DataGrid1.FirstDisplayedScrollingRowIndex
         PosDgv1 = DataGrid1.CurrentRow.Index
 
-        sql = "update " & NomeContabilità & " set Spunta= " & CStr(Valore)
+        sql = "update " & NomeTabella & " set Spunta= " & CStr(Valore)
 
         sql = sql & vbCrLf & " where  idtransazione=" & DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("idtransazione").Value
         cn.Execute(sql)

@@ -61,7 +61,8 @@ Public Class SvisteVarieTests
     End Sub
 
     ''' <summary>Automatic closing of the fields (ChiusuraPatrimonialiCAuto): Command9 loads the
-    ''' closing table with the balances of a cash account that holds money on two projects.</summary>
+    ''' closing table with the balances of a cash account that holds money on two projects; the
+    ''' project's balance ticked in the grid, Command3 closes it to the NGO.</summary>
     <Fact>
     Public Sub LaChiusuraAutomaticaDeiCampiCaricaISaldiDaChiudere()
         Dim db = Ditta.Db
@@ -81,7 +82,16 @@ Public Class SvisteVarieTests
         Dim r = Azienda.Sql(db, "select idprogettorendiconto, eurodepositi from [ChiusuraAutoOng" & CStr(Azienda.Campo("ApriDbSede", "NomePc")) & "] where idconto = 440 order by idprogettorendiconto")
         Assert.Equal({"10000001:200", "10000002:500"}, r.Rows.Cast(Of DataRow).Select(Function(x) x(0) & ":" & CDec(x(1)).ToString("0")))
         ' The grid shows them.
-        Assert.Equal(2, CType(Controllo(f, "DataGrid1"), DataGridView).Rows.Cast(Of DataGridViewRow).Count(Function(x) CStr(x.Cells("contoreport").Value) = "C.IV.2.440"))
+        Dim griglia = CType(Controllo(f, "DataGrid1"), DataGridView)
+        Assert.Equal(2, griglia.Rows.Cast(Of DataGridViewRow).Count(Function(x) CStr(x.Cells("contoreport").Value) = "C.IV.2.440"))
+        ' The project's row ticked in the grid is what Command3 closes to the NGO.
+        griglia.CurrentCell = griglia.Rows.Cast(Of DataGridViewRow).First(Function(x) CInt(x.Cells("idprogettorendiconto").Value) = 10000002).Cells("Spunta")
+        Azienda.Evento(griglia, "OnCellClick", New DataGridViewCellEventArgs(griglia.CurrentCell.ColumnIndex, griglia.CurrentCell.RowIndex))
+        Controllo(f, "Descrizione").Text = "Chiusura automatica"
+        Controllo(f, "DataReg").Text = "31/12/2024"
+        Clic(f, "Command3")
+        r = Azienda.Sql(db, "select idprogettorendiconto, sum(eurodepositi - europrelievi) from partitadoppia where idconto = 440 group by idprogettorendiconto order by 1")
+        Assert.Equal({"10000001:700", "10000002:0"}, r.Rows.Cast(Of DataRow).Select(Function(x) x(0) & ":" & CDec(x(1)).ToString("0")))
     End Sub
 
     ''' <summary>Year-end closing (ChiusurPerFineEs), exchange-difference funds' page: Button22 clears the
