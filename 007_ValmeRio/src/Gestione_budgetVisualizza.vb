@@ -114,7 +114,7 @@ Friend Class Gestione_budgetVisualizza
         ' The totals in conti are rebuilt only when the project has a non-empty Description. This
         ' must run before Ridimensiona, whose query reads FirstBudget and Revisions.
         If Not IsNt(Pagina) Then
-            Nome_tabella = NomeTabellaBdg.NomeTabellaBudget
+            Nome_tabella = F_TabBudget(Id_Progetto)
             sql = "Update conti set FirstBudget = (select "
             ' Currency ids above 1001 take the proposal sum. 1001 and below take the approved sum.
             If F_ValutaReport(Id_Progetto) > 1001 Then

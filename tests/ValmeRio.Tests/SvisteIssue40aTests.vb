@@ -25,4 +25,19 @@ Public Class SvisteIssue40aTests
         Assert.Equal({"Rossi Mario"}, dipendenti.Items.Cast(Of Object).Select(Function(i) dipendenti.GetItemText(i)))
         Assert.Equal(2, CType(Controllo(f, "DcProgetto"), ComboBox).Items.Count)
     End Sub
+
+    ''' <summary>Budget view (gestione_budgetVisualizza, the budget menu's ComBudget14) opened first in a
+    ''' session: its grid shows the project's budget, approved and revised.</summary>
+    <Fact>
+    Public Sub LaVistaDelBudgetMostraIlBudgetDelProgetto()
+        Azienda.Sql(Ditta.Db, "update progetti set Description = @p0 where ID = 10000001", "BudgetVista")
+        Azienda.Chiama("funzioniSynchroTabelleStandard", "CreaTabellaBudget", "BudgetVista")
+        Azienda.Sql(Ditta.Db, "insert into BudgetVista (IdConto, BudgetApproved, Revision1) values (100, 1000, 200)")
+        Azienda.Campo("NomeTabellaBdg", "NomeTabellaBudget") = ""
+        Dim menu = Apri("Avvio_budget")
+        Scegli(menu, "DcProg1", 10000001)
+        Clic(menu, "ComBudget14")
+        Dim riga = CType(Controllo(Azienda.Maschera("Gestione_budgetVisualizza"), "DataGrid1"), DataGridView).Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells("ContoReport").Value) = "C.IV.1.1")
+        Assert.Equal("1000 200", CDec(riga.Cells("FirstBudget").Value).ToString("0") & " " & CDec(riga.Cells("Revisions").Value).ToString("0"))
+    End Sub
 End Class
