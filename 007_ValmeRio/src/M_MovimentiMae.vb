@@ -610,7 +610,7 @@ Partial Friend Class M_MovimentiMae
 
                 ' One line marked Correzione is enough to lock the whole transaction. The form
                 ' then shows S_RcdLocked and closes before the grid or controls are loaded.
-                If rs.Fields.Item("Correzione").Value = True Then Correzione = True
+                If Not IsDBNull(rs.Fields.Item("Correzione").Value) AndAlso rs.Fields.Item("Correzione").Value = True Then Correzione = True
 
                 rs.MoveNext()
             End While

@@ -40,4 +40,18 @@ Public Class SvisteIssue40aTests
         Dim riga = CType(Controllo(Azienda.Maschera("Gestione_budgetVisualizza"), "DataGrid1"), DataGridView).Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells("ContoReport").Value) = "C.IV.1.1")
         Assert.Equal("1000 200", CDec(riga.Cells("FirstBudget").Value).ToString("0") & " " & CDec(riga.Cells("Revisions").Value).ToString("0"))
     End Sub
+
+    ''' <summary>Review of a posting (M_MovimentiMae, opened by Movimenti_Mae's double-click): a
+    ''' posting whose Correzione is NULL, as the debit notes post it, opens unlocked.</summary>
+    <Fact>
+    Public Sub UnaRegistrazioneSenzaCorrezioneNonEBloccata()
+        Const Riga = "insert into partitadoppia (NumeroTransazione, IdSede, DataTransazione, DataReport, IDConto, IdValuta, idprogettorendiconto, IdSedeCompetenza, EuroDepositi, EuroPrelievi, ImportoDepositi, ImportoPrelievi, Correzione) values (940, 1, @p0, @p0, @p1, 1001, 10000001, 1, @p2, @p3, @p2, @p3, NULL)"
+        Azienda.Sql(Ditta.Db, Riga, New Date(2024, 4, 2), 100, 0, 80)
+        Azienda.Sql(Ditta.Db, Riga, New Date(2024, 4, 2), 250, 80, 0)
+        Azienda.Campo("VariabiliComuni", "N_transizione") = 940
+        Azienda.Campo("VariabiliComuni", "Sede_Passaggio") = 1
+        Dim messaggi = Azienda.ModaliChiuse(Sub() Azienda.Chiama("TreatForms", "LoadForm", "M_MovimentiMae", True))
+        Assert.DoesNotContain(CStr(Azienda.Chiama("ModuleTraduzioni", "S_RcdLocked")), messaggi)
+        Assert.True(Azienda.Visibile("M_MovimentiMae"))
+    End Sub
 End Class
