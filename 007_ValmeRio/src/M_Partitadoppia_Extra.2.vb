@@ -85,6 +85,7 @@ Partial Friend Class M_Partitadoppia_Extra
     Private Sub Description_KeyPress(ByVal eventSender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Description.KeyPress
         If Asc(e.KeyChar) = 13 Or Asc(e.KeyChar) = 9 Then
             If Description.Text <> "" Then
+                C_descrizione = Description.Text
             End If
             Ref_Nr.Focus()
         End If

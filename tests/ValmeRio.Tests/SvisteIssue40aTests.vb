@@ -54,4 +54,22 @@ Public Class SvisteIssue40aTests
         Assert.DoesNotContain(CStr(Azienda.Chiama("ModuleTraduzioni", "S_RcdLocked")), messaggi)
         Assert.True(Azienda.Visibile("M_MovimentiMae"))
     End Sub
+
+    ''' <summary>Extra ledger's posting (M_Partitadoppia_Extra, opened by Movimenti_ContoExtra's
+    ''' double-click): the line it opens on, its description retyped (Enter) and its amount
+    ''' confirmed (Enter), is saved with the new description.</summary>
+    <Fact>
+    Public Sub LaDescrizioneDiUnaRigaExtraVieneSalvata()
+        Azienda.Sql(Ditta.Db, "insert into partitadoppiaExtra (NumeroTransazione, IdSede, DataTransazione, DataReport, IDConto, IdGruppo, IdValuta, idprogettorendiconto, IdSedeCompetenza, EuroDepositi, EuroPrelievi, ImportoDepositi, ImportoPrelievi, Description) values (950, 1, @p0, @p0, 100, 31, 1001, 10000001, 1, 60, 0, 60, 0, @p1)", New Date(2024, 4, 3), "Anticipo")
+        Azienda.Campo("VariabiliComuni", "N_transizione") = 950
+        Azienda.Campo("VariabiliComuni", "Sede_Passaggio") = 1
+        Azienda.Campo("VariabiliComuni", "Id_Progetto") = 10000001.0
+        Azienda.ModaliChiuse(Sub() Azienda.Chiama("TreatForms", "LoadForm", "M_Partitadoppia_Extra", True))
+        Dim f = Azienda.Maschera("M_Partitadoppia_Extra")
+        Assert.Equal("Anticipo", Controllo(f, "Description").Text)
+        Controllo(f, "Description").Text = "Anticipo a Rossi"
+        Azienda.Evento(Controllo(f, "Description"), "OnKeyPress", New KeyPressEventArgs(ChrW(13)))
+        Assert.Empty(Azienda.ModaliChiuse(Sub() Azienda.Evento(Controllo(f, "Eurodepositi"), "OnKeyPress", New KeyPressEventArgs(ChrW(13)))))
+        Assert.Equal("Anticipo a Rossi", CStr(Azienda.Sql(Ditta.Db, "select Description from partitadoppiaExtra where NumeroTransazione = 950").Rows(0)(0)))
+    End Sub
 End Class
