@@ -103,11 +103,11 @@ L1:
         For ik = 5 To 10000
             ' Column 3 and column 5 are both required. A cell holding a single space counts as
             ' empty.
-            If MyXl.Application.Cells(ik, 3).Value = " " Or IsNt(MyXl.Application.Cells(ik, 3).Value) Then
+            If MyXl.Application.Cells(ik, 3).Value & "" = " " Or IsNt(MyXl.Application.Cells(ik, 3).Value) Then
                 Righe_saltate = Righe_saltate + 1
                 GoTo Prossimoik
             End If
-            If MyXl.Application.Cells(ik, 5).Value = " " Or IsNt(MyXl.Application.Cells(ik, 5).Value) Then
+            If MyXl.Application.Cells(ik, 5).Value & "" = " " Or IsNt(MyXl.Application.Cells(ik, 5).Value) Then
                 Righe_saltate = Righe_saltate + 1
                 GoTo Prossimoik
             End If

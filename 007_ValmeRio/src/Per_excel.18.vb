@@ -54,7 +54,7 @@ ErroreOpen:
         rrcd1.Open("ContabilitaProgettoXls", cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
         For riga = 5 To 10000
-            If MyXl.Application.Cells(riga, 2).Value = " " Or IsNt(MyXl.Application.Cells(riga, 2).Value) Then
+            If MyXl.Application.Cells(riga, 2).Value & "" = " " Or IsNt(MyXl.Application.Cells(riga, 2).Value) Then
                 Righe_saltate = Righe_saltate + 1
                 GoTo Salta
             End If

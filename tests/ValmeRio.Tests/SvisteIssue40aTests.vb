@@ -72,4 +72,39 @@ Public Class SvisteIssue40aTests
         Assert.Empty(Azienda.ModaliChiuse(Sub() Azienda.Evento(Controllo(f, "Eurodepositi"), "OnKeyPress", New KeyPressEventArgs(ChrW(13)))))
         Assert.Equal("Anticipo a Rossi", CStr(Azienda.Sql(Ditta.Db, "select Description from partitadoppiaExtra where NumeroTransazione = 950").Rows(0)(0)))
     End Sub
+
+    ''' <summary>The workbook of an import (row 5 on), given to the import form's file dialog, and the
+    ''' Utilities menu's button that opens that form clicked.</summary>
+    Private Sub Importa(maschera As String, bottone As String, foglio As String, ParamArray celle() As Object)
+        Dim file = IO.Path.Combine(IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), Ditta.Db & "i")).FullName, foglio & ".xlsx")
+        Using libro As New ClosedXML.Excel.XLWorkbook()
+            Dim s = libro.AddWorksheet(foglio)
+            For i = 0 To celle.Length - 1 Step 2
+                s.Cell(5, CInt(celle(i))).Value = celle(i + 1)
+            Next
+            libro.SaveAs(file)
+        End Using
+        Dim f = Azienda.Maschera(maschera)
+        CType(f.GetType().GetProperty("OpenFileDialog1", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), FileDialog).FileName = file
+        Azienda.Campo("AbilitazioneUtente", "AB_Synchro") = True
+        Salvando(Sub() Clic(Apri("Avvio_utilities"), bottone))
+    End Sub
+
+    ''' <summary>Utilities > Command1, import of a project's bookkeeping: a row whose amount and date
+    ''' are a real number and date is staged.</summary>
+    <Fact>
+    Public Sub LaContabilitaDiProgettoConImportiNumericiVieneImportata()
+        Importa("ImportaDaFileXlsDaltalor", "Command1", "ContabilitaProgetto", 1, 1, 2, New Date(2024, 3, 15), 3, "Gasolio", 4, "B.7.1", 5, 120.5, 6, "Cassa", 7, "EUR")
+        Dim r = Azienda.Sql(Ditta.Db, "select Description, Expenses, Date from [ContabilitaProgetto" & CStr(Azienda.Campo("ApriDbSede", "NomePc")) & "]")
+        Assert.Equal({"Gasolio 120,50 15/03/2024"}, r.Rows.Cast(Of DataRow).Select(Function(x) String.Format("{0} {1:0.00} {2:dd/MM/yyyy}", x.ItemArray)))
+    End Sub
+
+    ''' <summary>Utilities > Command3, import of postings: a row whose date is a real date is
+    ''' staged.</summary>
+    <Fact>
+    Public Sub LePrimeNoteConDateVereVengonoImportate()
+        Importa("ImportaDaFileXlsPD", "Command3", "PN", 2, New Date(2024, 3, 16), 4, "ONG", 11, "Affitto", 15, 300)
+        Dim r = Azienda.Sql(Ditta.Db, "select Description, ImportoDepositi, DataTransazione from ContabilitaProgettoXls")
+        Assert.Equal({"Affitto 300,00 16/03/2024"}, r.Rows.Cast(Of DataRow).Select(Function(x) String.Format("{0} {1:0.00} {2:dd/MM/yyyy}", x.ItemArray)))
+    End Sub
 End Class
