@@ -50,7 +50,7 @@ Partial Module Per_excel
         MyXl.Application.Cells(1, 2).Value = "Anno " & Id_Anno
         MyXl.Application.Cells(1, 1).Value = "Progetto " & F_TitoloProgetto(Id_Progetto)
         MyXl.Application.Cells(1, 3).Value = "Data Inizio " & F_DataInizio(Id_Progetto)
-        MyXl.Application.Cells(1, 4).Value = " Data fine " & F_DataInizio(Id_Progetto)
+        MyXl.Application.Cells(1, 4).Value = " Data fine " & F_DataFine(Id_Progetto)
         MyXl.Application.Cells(1, 5).Value = " Data Proroga " & F_DataProroga(Id_Progetto)
         ' Called before the recordset below is opened on cn_temp.
         Apri_Temp()

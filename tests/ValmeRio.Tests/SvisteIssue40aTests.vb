@@ -107,4 +107,19 @@ Public Class SvisteIssue40aTests
         Dim r = Azienda.Sql(Ditta.Db, "select Description, ImportoDepositi, DataTransazione from ContabilitaProgettoXls")
         Assert.Equal({"Affitto 300,00 16/03/2024"}, r.Rows.Cast(Of DataRow).Select(Function(x) String.Format("{0} {1:0.00} {2:dd/MM/yyyy}", x.ItemArray)))
     End Sub
+
+    ''' <summary>Utilities > Command9, export of a project's bookkeeping (PreparaFilesExcel, CmdExp):
+    ''' the Attivita sheet heads the project's start and end dates.</summary>
+    <Fact>
+    Public Sub LEsportazioneDelProgettoScriveLaDataDiFine()
+        Azienda.Sql(Ditta.Db, "update progetti set Description = @p0, IdDateStart = @p1, IdDateEnd = @p2 where ID = 10000002", "BudgetKenya", New Date(2024, 1, 1), New Date(2025, 6, 30))
+        Clic(Apri("Avvio_utilities"), "Command9")
+        Dim f = Azienda.Maschera("PreparaFilesExcel")
+        Scegli(f, "DcProgetto", 10000002)
+        Controllo(f, "TxtTesto").Text = "Esporta"
+        Dim cartella = Salvando(Sub() Clic(f, "CmdExp"))
+        Using libro As New ClosedXML.Excel.XLWorkbook(IO.Path.Combine(cartella, "Esporta.xlsx"))
+            Assert.Equal({"Data Inizio 01/01/2024", " Data fine 30/06/2025"}, {libro.Worksheet("Attivita").Cell("C1").GetString(), libro.Worksheet("Attivita").Cell("D1").GetString()})
+        End Using
+    End Sub
 End Class
