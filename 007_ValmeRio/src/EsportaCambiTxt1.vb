@@ -103,19 +103,19 @@ errtab1:
         objStreamWriter = New System.IO.StreamWriter(NomeFolder & "Cambi.txt")
 
         sql = ""
-        sql = sql & vbCrLf & "IdValuta & """""
-        sql = sql & vbCrLf & ";"""
-        sql = sql & vbCrLf & "Inizio & """""
-        sql = sql & vbCrLf & ";"""
-        sql = sql & vbCrLf & "Fine & """""
-        sql = sql & vbCrLf & ";"""
-        sql = sql & vbCrLf & "Tasso & """""
-        sql = sql & vbCrLf & ";"""
-        sql = sql & vbCrLf & "idprogetto & """""
-        sql = sql & vbCrLf & ";"""
-        sql = sql & vbCrLf & "idsede & """""
-        sql = sql & vbCrLf & ";"""
-        sql = sql & vbCrLf & "TassoCalcolato & """""
+        sql = sql & "IdValuta"
+        sql = sql & ";"
+        sql = sql & "Inizio"
+        sql = sql & ";"
+        sql = sql & "Fine"
+        sql = sql & ";"
+        sql = sql & "Tasso"
+        sql = sql & ";"
+        sql = sql & "idprogetto"
+        sql = sql & ";"
+        sql = sql & "idsede"
+        sql = sql & ";"
+        sql = sql & "TassoCalcolato"
         objStreamWriter.WriteLine(sql)
 
         ' The field order must stay the same as in the header built above: IdValuta, Inizio, Fine,
@@ -124,17 +124,17 @@ errtab1:
         Do While Not rrcd1.EOF
             sql = ""
             sql = sql & rrcd1.Fields("IdValuta").Value
-            sql = sql & vbCrLf & ";"
+            sql = sql & ";"
             sql = sql & rrcd1.Fields("Inizio").Value
-            sql = sql & vbCrLf & ";"
+            sql = sql & ";"
             sql = sql & rrcd1.Fields("Fine").Value
-            sql = sql & vbCrLf & ";"
+            sql = sql & ";"
             sql = sql & rrcd1.Fields("Tasso").Value
-            sql = sql & vbCrLf & ";"
+            sql = sql & ";"
             sql = sql & rrcd1.Fields("idprogetto").Value
-            sql = sql & vbCrLf & ";"
+            sql = sql & ";"
             sql = sql & rrcd1.Fields("idsede").Value
-            sql = sql & vbCrLf & ";"
+            sql = sql & ";"
             sql = sql & rrcd1.Fields("TassoCalcolato").Value
             objStreamWriter.WriteLine(sql)
             rrcd1.MoveNext()
@@ -155,36 +155,36 @@ errtab1:
         objStreamWriter = New System.IO.StreamWriter(NomeFolder & "CambiDiretti.txt")
 
         sql = ""
-        sql = sql & vbCrLf & "IdValuta & """""
-        sql = sql & vbCrLf & ";"""
-        sql = sql & vbCrLf & "Inizio & """""
-        sql = sql & vbCrLf & ";"""
-        sql = sql & vbCrLf & "Fine & """""
-        sql = sql & vbCrLf & ";"""
-        sql = sql & vbCrLf & "Tasso & """""
-        sql = sql & vbCrLf & ";"""
-        sql = sql & vbCrLf & "idprogetto & """""
-        sql = sql & vbCrLf & ";"""
-        sql = sql & vbCrLf & "idsede & """""
-        sql = sql & vbCrLf & ";"""
-        sql = sql & vbCrLf & "TassoCalcolato & """""
+        sql = sql & "IdValuta"
+        sql = sql & ";"
+        sql = sql & "Inizio"
+        sql = sql & ";"
+        sql = sql & "Fine"
+        sql = sql & ";"
+        sql = sql & "Tasso"
+        sql = sql & ";"
+        sql = sql & "idprogetto"
+        sql = sql & ";"
+        sql = sql & "idsede"
+        sql = sql & ";"
+        sql = sql & "TassoCalcolato"
         objStreamWriter.WriteLine(sql)
 
         rrcd1.Open("select * from cambiDiretti order by inizio,idValuta", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         Do While Not rrcd1.EOF
             sql = ""
             sql = sql & rrcd1.Fields("IdValuta").Value
-            sql = sql & vbCrLf & ";"
+            sql = sql & ";"
             sql = sql & rrcd1.Fields("Inizio").Value
-            sql = sql & vbCrLf & ";"
+            sql = sql & ";"
             sql = sql & rrcd1.Fields("Fine").Value
-            sql = sql & vbCrLf & ";"
+            sql = sql & ";"
             sql = sql & rrcd1.Fields("Tasso").Value
-            sql = sql & vbCrLf & ";"
+            sql = sql & ";"
             sql = sql & rrcd1.Fields("idprogetto").Value
-            sql = sql & vbCrLf & ";"
+            sql = sql & ";"
             sql = sql & rrcd1.Fields("idsede").Value
-            sql = sql & vbCrLf & ";"
+            sql = sql & ";"
             sql = sql & rrcd1.Fields("TassoCalcolato").Value
 
             objStreamWriter.WriteLine(sql)
@@ -206,44 +206,44 @@ errtab1:
         objStreamWriter = New System.IO.StreamWriter(NomeFolder & "CambiFissi.txt")
 
         sql = ""
-        sql = sql & vbCrLf & "IdValuta & """""
-        sql = sql & vbCrLf & ";"""
-        sql = sql & vbCrLf & "Inizio & """""
-        sql = sql & vbCrLf & ";"""
-        sql = sql & vbCrLf & "Fine & """""
-        sql = sql & vbCrLf & ";"""
-        sql = sql & vbCrLf & "Tasso & """""
-        sql = sql & vbCrLf & ";"""
-        sql = sql & vbCrLf & "idprogetto & """""
-        sql = sql & vbCrLf & ";"""
-        sql = sql & vbCrLf & "idsede & """""
-        sql = sql & vbCrLf & ";"""
-        sql = sql & vbCrLf & "TassoCalcolato & """""
-        sql = sql & vbCrLf & ";"""
-        sql = sql & vbCrLf & "IdValutaReport"
-        sql = sql & vbCrLf & ";"""
-        sql = sql & vbCrLf & "Dividi"
+        sql = sql & "IdValuta"
+        sql = sql & ";"
+        sql = sql & "Inizio"
+        sql = sql & ";"
+        sql = sql & "Fine"
+        sql = sql & ";"
+        sql = sql & "Tasso"
+        sql = sql & ";"
+        sql = sql & "idprogetto"
+        sql = sql & ";"
+        sql = sql & "idsede"
+        sql = sql & ";"
+        sql = sql & "TassoCalcolato"
+        sql = sql & ";"
+        sql = sql & "IdValutaReport"
+        sql = sql & ";"
+        sql = sql & "Dividi"
         objStreamWriter.WriteLine(sql)
 
         rrcd1.Open("select * from cambiFissi order by inizio,idValuta", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         Do While Not rrcd1.EOF
             sql = ""
             sql = sql & rrcd1.Fields("IdValuta").Value
-            sql = sql & vbCrLf & ";"
+            sql = sql & ";"
             sql = sql & rrcd1.Fields("Inizio").Value
-            sql = sql & vbCrLf & ";"
+            sql = sql & ";"
             sql = sql & rrcd1.Fields("Fine").Value
-            sql = sql & vbCrLf & ";"
+            sql = sql & ";"
             sql = sql & rrcd1.Fields("Tasso").Value
-            sql = sql & vbCrLf & ";"
+            sql = sql & ";"
             sql = sql & rrcd1.Fields("idprogetto").Value
-            sql = sql & vbCrLf & ";"
+            sql = sql & ";"
             sql = sql & rrcd1.Fields("idsede").Value
-            sql = sql & vbCrLf & ";"
+            sql = sql & ";"
             sql = sql & rrcd1.Fields("TassoCalcolato").Value
-            sql = sql & vbCrLf & ";"
+            sql = sql & ";"
             sql = sql & rrcd1.Fields("IdValutaReport").Value
-            sql = sql & vbCrLf & ";"
+            sql = sql & ";"
             sql = sql & rrcd1.Fields("Dividi").Value
             objStreamWriter.WriteLine(sql)
             rrcd1.MoveNext()
