@@ -4154,7 +4154,7 @@ CREATE TABLE  partitadoppia(
  ,AValuta numeric (19, 4)  NULL
  ,DareBLoco numeric (19,2)  NULL
  ,AvereBLoco numeric (19,2)  NULL
- ,idPagamento int NOT NULL  DEFAULT ((1))
+ ,idPagamento int NULL
  ,TassoBil    Decimal (18,4)  null
  , NrRes Int NULL
 , Quantita  Decimal(12,2) NULL

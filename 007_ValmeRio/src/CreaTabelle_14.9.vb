@@ -261,7 +261,7 @@ Partial Module CreaTabelle_14
         Ssql = Ssql & vbCrLf & " ,AValuta numeric (19, 4)  NULL"
         Ssql = Ssql & vbCrLf & " ,DareBLoco numeric (19,2)  NULL"
         Ssql = Ssql & vbCrLf & " ,AvereBLoco numeric (19,2)  NULL"
-        Ssql = Ssql & vbCrLf & " ,idPagamento int NOT NULL  DEFAULT ((1))"
+        Ssql = Ssql & vbCrLf & " ,idPagamento int NULL"
         ' TassoBil keeps four decimals, two fewer than TassoCambio.
         Ssql = Ssql & vbCrLf & " ,TassoBil    Decimal (18,4)  null"
         Ssql = Ssql & vbCrLf & " , NrRes Int NULL"
@@ -482,7 +482,8 @@ Partial Module CreaTabelle_14
         Ssql = Ssql & vbCrLf & " ,QuotaDeduzione float   NULL"
         Ssql = Ssql & vbCrLf & " ,IdSedeCompetenza int NULL"
         Ssql = Ssql & vbCrLf & " ,IdSedeAmm int NULL"
-        ' idpagamento is NOT NULL with default 1, as in partitadoppia.
+        ' idpagamento is NOT NULL with default 1, while partitadoppia allows NULL. A copied row
+        ' carrying NULL fails instead of taking the default.
         Ssql = Ssql & vbCrLf & " ,idpagamento int NOT NULL  DEFAULT ((1))"
         Ssql = Ssql & vbCrLf & " ,IdPrevidenza int NULL"
         Ssql = Ssql & vbCrLf & " ,IdImpegnoDettaglio int NULL"
