@@ -7126,6 +7126,33 @@ INSERT INTO DatiGenerali (ID, Descrizione, Contatore) VALUES
  (15, N'Usa C/Transitorio Economico', 0);
 SET IDENTITY_INSERT DatiGenerali OFF
 GO
+-- The account classes (conti.IdMastro, gruppicoge.IDMacro) and the balance order that joins them by
+-- IDMacroContiCoge (ControllaSedi, the CEE balances, StampeBilanci1_14.4's TmpBilancio); no form adds
+-- them. Classes as the code reads them: 3 assets (the C.IV cash and bank groups) and 2 liabilities,
+-- named as ModUpdateDB renames them; 1 incomes and 4 costs (F_Economico, F_EconomicoCosto), 5 and 6
+-- memory accounts (GruppiCogeRiclCee's Z.99 and Z), named as Dialog.6 (Aggiorna_EN) names these kinds.
+-- OrdineBilancio 1-6 as Dialog.6 and ModUpdateDB number them, Ordine as StampeBilanci1_14.4 gives it:
+-- 1 balance sheet, 2 profit and loss, 3 memory accounts.
+SET IDENTITY_INSERT macroconticoge ON;
+INSERT INTO macroconticoge (IDMacro, Natura) VALUES
+ (1, N'Incomes'),
+ (2, N'Patrimonio Passivo'),
+ (3, N'Patrimonio Attivo'),
+ (4, N'Expenditures'),
+ (5, N'Memory Accounts'),
+ (6, N'Memeory Account For Closing/Opening Bal');
+SET IDENTITY_INSERT macroconticoge OFF
+GO
+SET IDENTITY_INSERT OrdineBilancio ON;
+INSERT INTO OrdineBilancio (IDMacro, Natura, IDMacroContiCoge, Ordine) VALUES
+ (1, N'Patrimonio Attivo', 3, 1),
+ (2, N'Patrimonio Passivo', 2, 1),
+ (3, N'Incomes', 1, 2),
+ (4, N'Expenditures', 4, 2),
+ (5, N'Memory Accounts', 5, 3),
+ (6, N'Memeory Account For Closing/Opening Bal', 6, 3);
+SET IDENTITY_INSERT OrdineBilancio OFF
+GO
 -- End of the new company's settings rows.
 -- The contact names that ChiusuraProgettiUltima reads back for its donor, partner and third-party
 -- boxes (CaricaValore("contatt1", "nomeesocietà", ...)); no schema builder of the parts makes it.

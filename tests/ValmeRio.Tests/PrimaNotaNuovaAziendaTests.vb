@@ -38,4 +38,16 @@ Public Class PrimaNotaNuovaAziendaTests
         Clic(f, "Command1")
         Assert.Equal("100:0-250 400:250-0", Movimenti(Ultima()))
     End Sub
+
+    ''' <summary>Book-Keeping (Avvio_contabilita) lists the offices' balances of the year after the
+    ''' books' closing (VisualizzaSedi, over ControllaSedi's join of the accounts' class to
+    ''' OrdineBilancio): Nairobi's rent paid from its bank shows.</summary>
+    <Fact>
+    Public Sub LeSediMostranoIlSaldoDellAnno()
+        For Each riga In {New Object() {400, 100, 0}, New Object() {110, 0, 100}}
+            Azienda.Sql(Ditta.Db, "insert into partitadoppia (NumeroTransazione, IdSede, DataTransazione, DataReport, IdConto, IdGruppo, IdProgetto, IdProgettoRendiconto, IdValuta, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi, Description, IdSedeCompetenza, IdSedeAmm) values (970, 1, @p0, @p0, @p1, 52, 10000002, 10000002, 1001, @p2, @p3, @p2, @p3, @p4, 2, 2)", New Date(2024, 4, 5), riga(0), riga(1), riga(2), "Affitto Nairobi")
+        Next
+        Dim griglia = CType(Controllo(Apri("Avvio_contabilita"), "DataGrid1"), DataGridView)
+        Assert.Contains("Nairobi:100", griglia.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) CStr(r.Cells(0).Value) & ":" & CDec(r.Cells(1).Value).ToString("0")))
+    End Sub
 End Class
