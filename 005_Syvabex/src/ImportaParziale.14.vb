@@ -131,7 +131,7 @@ Partial Class ImportaParziale
 
         'aggiorna cambi 
         sql = "DELETE FROM Cambi "
-        sql = sql & vbCrLf & " WHERE EXISTS (SELECT Id  from TempCambi" & NomePc & " where  id = CambiDiretti.IDProgetto and Sel = 1)"
+        sql = sql & vbCrLf & " WHERE EXISTS (SELECT Id  from TempCambi" & NomePc & " where  IdProgetto = Cambi.IDProgetto and Sel = 1)"
         cn.Execute(sql)
         Comunica.Text = "Cambi Fissi in Euro"
 

@@ -38,7 +38,7 @@ Partial Friend Class ImportaParziale
         cn.Execute(sql)
 
         sql = "DELETE FROM Cambi "
-        sql = sql & vbCrLf & " WHERE EXISTS (SELECT Id  from TempNomiBudget" & NomePc & " where  id = CambiFissi.IDProgetto and Sel = 1)"
+        sql = sql & vbCrLf & " WHERE EXISTS (SELECT Id  from TempNomiBudget" & NomePc & " where  id = Cambi.IDProgetto and Sel = 1)"
         cn.Execute(sql)
 
         Comunica.Text = "Cambi Fissi"
@@ -172,7 +172,7 @@ Partial Friend Class ImportaParziale
         Me.Refresh()
 
         sql = "DELETE FROM Cambi "
-        sql = sql & vbCrLf & " WHERE EXISTS (SELECT Id  from TempCambi" & NomePc & " where  id = CambiDiretti.IDProgetto and Sel = 1)"
+        sql = sql & vbCrLf & " WHERE EXISTS (SELECT Id  from TempCambi" & NomePc & " where  IdProgetto = Cambi.IDProgetto and Sel = 1)"
         cn.Execute(sql)
 
         Comunica.Text = "Cambi Fissi in Euro"

@@ -38,4 +38,30 @@ Public Class ImportaParzialeTests
         Assert.Equal(2, CInt(righe.Rows(0)("idSede")))
         Assert.True(CBool(righe.Rows(0)("PrevaleLoco")))
     End Sub
+
+    ''' <summary>Rates to euro's page (TabPage3), the office's backup restored as this computer's
+    ''' synchro database: Button6 replaces the rates of the project the office ticks (FieldPrev) with
+    ''' the office's.</summary>
+    <Fact>
+    Public Sub ICambiInEuroDelProgettoSonoQuelliDellaSede()
+        Const Cambio = "insert into cambi (IdValuta, Inizio, Fine, Tasso, IdProgetto, IdSede) values (1002, @p0, @p1, @p2, 10000002, 2)"
+        Azienda.Sql(Ditta.Db, "insert into valute (Id, Descrizione) values (1002, @p0)", "KES")
+        Azienda.Sql(Ditta.Db, "insert into progetti (ID, TitoloBreve, IdSede, IdWhat, FieldPrev) values (10000002, @p0, 2, 3, 1)", "Pozzi Kenya")
+        Dim sy = "CogeDatiSynchro" & CStr(Azienda.Campo("ApriDbSede", "NomePc"))
+        Azienda.Sql("master", "BACKUP DATABASE [" & Ditta.Db & "] TO DISK = N'C:\coge\Backup\" & Ditta.Db & ".bak'")
+        Azienda.Sql("master", "RESTORE DATABASE [" & sy & "] FROM DISK = N'C:\coge\Backup\" & Ditta.Db & ".bak' WITH REPLACE")
+        Azienda.Sql(sy, Cambio, New Date(2024, 4, 1), New Date(2024, 4, 30), 150)
+        Azienda.Sql(Ditta.Db, Cambio, New Date(2024, 3, 1), New Date(2024, 3, 31), 140)
+        Azienda.Campo("Variabili", "StringaSynchro") = Azienda.Campo("ApriDbSede", "ConnServer") & "Database=" & sy & ";"
+        Azienda.Campo("VariabiliComuni", "Id_sede") = 2.0
+        Azienda.Campo("Funzioni_datadefinitiva", "Id_DataBilancio") = New Date(2023, 12, 31)
+        Dim f = Azienda.Maschera("ImportaParziale")
+        Azienda.ModaliChiuse(Sub() Azienda.Chiama("TreatForms", "LoadForm", "ImportaParziale", True))
+        Dim pagina = Azienda.Controllo(Of TabPage)(f, "TabPage3")
+        CType(pagina.Parent, TabControl).SelectedTab = pagina
+        Azienda.ModaliChiuse(Sub() Azienda.Evento(pagina, "OnEnter", EventArgs.Empty))
+        Azienda.ModaliChiuse(Sub() Azienda.Controllo(Of Button)(f, "Button6").PerformClick())
+        Dim r = Azienda.Sql(Ditta.Db, "select Tasso from cambi where IdProgetto = 10000002")
+        Assert.Equal({150}, r.Rows.Cast(Of DataRow).Select(Function(x) CInt(x(0))))
+    End Sub
 End Class
