@@ -109,14 +109,14 @@ Partial Friend Class StrutturaBustaPaga
 
     Private Sub Command9_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command9.Click
         ' A save happens only with a title, a usable account pair, F_Economico(C_Oneri) returning
-        ' False, and both contract type and country set. The first three checks leave without any
+        ' True, and both contract type and country set. The first three checks leave without any
         ' message. The account check blocks only when IsNt holds for both accounts.
         If IsNt(Titolo.Text) = True Then
 
         ElseIf IsNt(C_Oneri) = True And IsNt(C_Debito) = True Then
 
 
-        ElseIf F_Economico(C_Oneri) = True Then
+        ElseIf F_Economico(C_Oneri) = False Then
 
         ElseIf IsNt(C_Tipoanagrafica) = True Then
             DcTipoAnagr.Focus()

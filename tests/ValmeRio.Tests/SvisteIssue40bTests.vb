@@ -3,7 +3,7 @@ Imports Xunit
 
 ''' <summary>
 ''' Jobs of ValmeRio that stopped or came out wrong on a slip of the program's own code (issue 40):
-''' the rates of the import from another office.
+''' the rates of the import from another office, a payroll rule.
 ''' </summary>
 Public Class SvisteIssue40bTests
     Inherits Contabilita
@@ -43,5 +43,26 @@ Public Class SvisteIssue40bTests
         Clic(f, "Button6")
         Dim r = Azienda.Sql(Ditta.Db, "select Tasso from cambi where IdProgetto = 10000002")
         Assert.DoesNotContain(140, r.Rows.Cast(Of DataRow).Select(Function(x) CInt(x(0))))
+    End Sub
+
+    ''' <summary>Payroll rules (StrutturaBustaPaga, Personnel menu): a branch's rule with its title, a
+    ''' charge account from its list and a debt account, saved with Command9, is stored.</summary>
+    <Fact>
+    Public Sub UnaRegolaDellaBustaPagaSiSalva()
+        Const Conto = "insert into conti (IdConto, NomeConto, ContoReport, IdChiave, IdProgetto, IdGruppoCoge, IdMastro, IDTipoConto) values (@p0, @p1, @p2, @p2, 10000001, 52, @p3, 1)"
+        Azienda.Sql(Ditta.Db, Conto, 700, "Stipendi", "B.9.700", 4)
+        Azienda.Sql(Ditta.Db, Conto, 710, "Debiti verso il personale", "D.9.710", 2)
+        ' Country 1 is the head office's: a branch's country after it.
+        Azienda.Sql(Ditta.Db, "insert into stati (DescStato) values (@p0), (@p1)", "Italia", "Kenya")
+        Dim stato = CInt(Azienda.Sql(Ditta.Db, "select max(IdStato) from stati").Rows(0)(0))
+        Azienda.Sql(Ditta.Db, "update elencosedi set IdStato = @p0 where Città = @p1", stato, "Nairobi")
+        Dim f = Apri("StrutturaBustaPaga")
+        Scegli(f, "DcStati", stato)
+        Controllo(f, "Titolo").Text = "Stipendio"
+        Scegli(f, "DcCombo0", 700)
+        Scegli(f, "DcCombo1", 710)
+        Clic(f, "Command9")
+        Dim r = Azienda.Sql(Ditta.Db, "select IdContoD, IdContoA, IdStato from BustePagaStd2024 where Description = @p0", "Stipendio")
+        Assert.Equal({700, 710, stato}, r.Rows.Cast(Of DataRow).Single().ItemArray.Select(Function(v) CInt(v)))
     End Sub
 End Class
