@@ -7,13 +7,14 @@ Partial Module ImportaInHq1
     Dim CnS As New ADODB.Connection
 
     ''' <summary>
-    ''' Import runs on CnS and export on cn; errorImp is cleared so it reflects only this call.
+    ''' Import runs on cn_Synchro and export on cn; errorImp is cleared so it reflects only this
+    ''' call.
     ''' </summary>
     Public Sub CreaEseguiSpImport(ByRef Comando As String)
         errorImp = False
         ' The drop fails when no earlier procedure exists, so that error is ignored.
         On Error Resume Next
-        CnS.Execute("
+        cn_Synchro.Execute("
                        DROP PROCEDURE Sp_ImpTabella" & NomePc & "
                        ")
         On Error GoTo err_
@@ -27,9 +28,9 @@ Partial Module ImportaInHq1
         Sql = Sql & "BEGIN " & vbCrLf
         Sql = Sql & Comando & vbCrLf
         Sql = Sql & "End " & vbCrLf
-        CnS.Execute(Sql)
+        cn_Synchro.Execute(Sql)
 
-        CnS.Execute("Sp_ImpTabella" & NomePc)
+        cn_Synchro.Execute("Sp_ImpTabella" & NomePc)
         Exit Sub
 err_:
         MsgBox(Err.Description)

@@ -45,6 +45,19 @@ Public Class SvisteIssue40bTests
         Assert.DoesNotContain(140, r.Rows.Cast(Of DataRow).Select(Function(x) CInt(x(0))))
     End Sub
 
+    ''' <summary>Import from an office (ImportaParziale), first page: Button3 brings the fixed rates
+    ''' and the rates to euro of the listed projects from the office, in place of those held.</summary>
+    <Fact>
+    Public Sub ICambiDellaSedeSonoImportati()
+        Dim sy = Synchro()
+        Azienda.Sql(sy, Cambio, New Date(2024, 4, 1), New Date(2024, 4, 30), 150)
+        Azienda.Sql(Ditta.Db, Cambio, New Date(2024, 3, 1), New Date(2024, 3, 31), 140)
+        Dim messaggi = Clic(Apri("ImportaParziale"), "Button3")
+        Assert.Equal({"Load Exchange Rates ? ", "Done!!!!!"}, messaggi)
+        Dim r = Azienda.Sql(Ditta.Db, "select Tasso from cambi where IdProgetto = 10000002")
+        Assert.Equal({150}, r.Rows.Cast(Of DataRow).Select(Function(x) CInt(x(0))))
+    End Sub
+
     ''' <summary>Payroll rules (StrutturaBustaPaga, Personnel menu): a branch's rule with its title, a
     ''' charge account from its list and a debt account, saved with Command9, is stored.</summary>
     <Fact>
