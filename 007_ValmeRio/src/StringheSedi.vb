@@ -24,7 +24,7 @@ Module StringheSedi
     Public EliminoPd As Boolean
 
     ''' <summary>
-    ''' Looks up the Elencocoordinamenti row whose idareageo equals the argument and returns its
+    ''' Looks up the AreeGeografiche row whose idareageo equals the argument and returns its
     ''' idsedeprincipale. It returns 0 when there is no row.
     ''' </summary>
     Public Function F_IdSedeAreaGeo(ByRef C_Sede As Double) As Double
@@ -33,7 +33,7 @@ Module StringheSedi
         F_IdSedeAreaGeo = 0
         If IsNothing.IsNt(C_Sede) Then Exit Function
         rs = New Recordset
-        k = "select * from Elencocoordinamenti where idareageo = " & C_Sede
+        k = "select * from AreeGeografiche where idareageo = " & C_Sede
         rs.Open(k, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         If Not rs.EOF Then
             ' There is no ORDER BY, so if several rows match, the first one the recordset returns
