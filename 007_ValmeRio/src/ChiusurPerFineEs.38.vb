@@ -96,7 +96,7 @@ Partial Friend Class ChiusurPerFineEs
 		DataCombo2.Text = CaricaValore("contatti", "nomesocietà", "idcontatto", C_contattoRR)
 		sql = "Select idconto, ContoReport + ' ' + NomeConto as NomeConto from conti"
 		sql = sql & vbCrLf & " where (idprogetto = 10000001) "
-		sql = sql & vbCrLf & " and (( idmastro = 2)   OR (idmastro =nd not IdGruppi like 'C.IV%'))"
+		sql = sql & vbCrLf & " and (( idmastro = 2)   OR (idmastro =3 and not IdGruppi like 'C.IV%'))"
 		sql = sql & vbCrLf & " and NOT ("
 		sql = sql & vbCrLf & "      IDConto =  " & F_ContoInvii()
 		sql = sql & vbCrLf & "      OR IDConto =  " & F_ContoTransfersDaLoco()

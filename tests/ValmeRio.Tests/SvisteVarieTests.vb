@@ -4,8 +4,8 @@ Imports Xunit
 ''' <summary>
 ''' Jobs of ValmeRio that stopped or came out wrong on a slip of the program's own code: the first
 ''' geographic area of a company, a second contract of the session, the automatic closing of the
-''' fields' balance-sheet accounts, the exchange-difference funds' page of the year-end closing and
-''' the change of administrative office of postings that include a payslip.
+''' fields' balance-sheet accounts, the exchange-difference funds' and deferred amounts' pages of
+''' the year-end closing and the change of administrative office of postings that include a payslip.
 ''' </summary>
 Public Class SvisteVarieTests
     Inherits Contabilita
@@ -93,6 +93,20 @@ Public Class SvisteVarieTests
         Dim griglia = CType(Controllo(f, "DataGridDiffC"), DataGridView)
         Assert.Empty(messaggi)
         Assert.Equal({"Crediti", "Crediti Euro", "Debiti", "Debiti Euro"}, griglia.Columns.Cast(Of DataGridViewColumn).Select(Function(c) c.Name).Where(Function(n) n.StartsWith("Crediti") OrElse n.StartsWith("Debiti")))
+    End Sub
+
+    ''' <summary>Year-end closing (ChiusurPerFineEs), deferred amounts' page: once built (Button9),
+    ''' Button8 clears it and lists the accounts to defer, a debt account and a credit account outside
+    ''' the banks.</summary>
+    <Fact>
+    Public Sub IRateiERiscontiElencanoIContiDaRinviare()
+        Azienda.Sql(Ditta.Db, Conto, 620, "Debiti diversi", "D.14.1", 52, "D.07", 2)
+        Azienda.Sql(Ditta.Db, Conto, 630, "Crediti diversi", "C.II.5.1", 52, "C.II.5", 3)
+        Dim f = Apri("ChiusurPerFineEs")
+        Clic(f, "Button9")
+        Assert.Empty(Clic(f, "Button8"))
+        Dim conti = CType(Controllo(f, "CBRiscP"), ComboBox)
+        Assert.Equal({"C.II.5.1 Crediti diversi", "D.14.1 Debiti diversi"}, conti.Items.Cast(Of Object).Select(Function(i) conti.GetItemText(i)).Where(Function(t) t.Contains("diversi")).OrderBy(Function(t) t))
     End Sub
 
     ''' <summary>Journal entry in currency (I_partita_doppia_ConValuta, opened from the accounting
