@@ -129,7 +129,7 @@ acapo:
                 sql = sql & vbCrLf & " and IdTipoAnagrafica =  " & C_tipo
             End If
             sql = sql & vbCrLf & " ORDER BY NomeSocietà "
-            Call CaricaCB1(DataContatti, sql, "NomeSocietà + ' ' + Badge", "IdContatto")
+            Call CaricaCB1(DataContatti, sql, "nomesocietà", "IdContatto")
             VisualizzaFiltri()
             With DataContatti
                 .Select(0, Len(.Text))
@@ -144,7 +144,7 @@ acapo:
                 sql = sql & vbCrLf & " and IdTipoAnagrafica =  " & C_tipo
             End If
             sql = sql & vbCrLf & " ORDER BY NomeSocietà "
-            Call CaricaCB1(DataContatti, sql, "NomeSocietà + ' ' + Badge", "IdContatto")
+            Call CaricaCB1(DataContatti, sql, "nomesocietà", "IdContatto")
             VisualizzaFiltri()
             With DataContatti
                 .Select(0, Len(.Text))

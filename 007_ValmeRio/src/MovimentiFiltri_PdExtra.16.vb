@@ -83,7 +83,7 @@ Partial Friend Class MovimentiFiltri_PdExtra
             End If
 
         End If
-        If IsNothing.IsNt(Id_gruppoMastro) = False Then
+        If IsNothing.IsNt(C_gruppoMastro) = False Then
 
             If InStr(1, StringaAgg, "where") <> 0 Then
                 StringaAgg = StringaAgg & vbCrLf & " and "
@@ -92,7 +92,7 @@ Partial Friend Class MovimentiFiltri_PdExtra
 
             End If
 
-            StringaAgg = StringaAgg & vbCrLf & " p.idgruppo = " & Id_gruppoMastro
+            StringaAgg = StringaAgg & vbCrLf & " p.idgruppo = " & C_gruppoMastro
 
         End If
 

@@ -75,6 +75,36 @@ Public Class SchemaAziendaTests
         Assert.NotEqual(0, CInt(Azienda.Sql(db, "select isnull(Spunta, 0) from partitadoppiaextra where NumeroTransazione = 951").Rows(0)(0)))
     End Sub
 
+    ''' <summary>The extra ledger's movements (MovimentiFiltri_PdExtra, as the extra-accounting report
+    ''' opens it): a chart group picked in DataConti keeps that group's rows (Command2), and the
+    ''' contacts reloaded with F9 show their names, here as in MovimentiFiltri_Pd and EsportaInExcel.
+    ''' </summary>
+    <Fact>
+    Public Sub IlLibroExtraSiFiltraPerGruppoEDaNomeAiContatti()
+        Dim db = Ditta.Db
+        Azienda.Sql(db, "insert into gruppicoge (IDGruppo, IdGruppi, Gruppi, category, BudgetItem, Dettagli, number1) values (61, 'B.61', @p0, 'E', 'B.61', @p0, 1)", "Missioni")
+        Azienda.Sql(db, "insert into conti (IdConto, NomeConto, ContoReport, IdChiave, IdProgetto, IdGruppoCoge, IdMastro, IDTipoConto) values (640, @p0, 'B.61.1', 'B.61.1', 10000001, 61, 4, 1)", "Viaggi")
+        Azienda.Sql(db, "insert into contatti (IdContatto, NomeSocietà, Badge) values (61, @p0, @p1)", "Hotel Sole", "H61")
+        Const Riga = "insert into partitadoppiaextra (NumeroTransazione, IdSede, DataTransazione, DataReport, IdConto, IdGruppo, IdProgetto, IdProgettoRendiconto, IdValuta, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi, Description, IdSedeCompetenza, IdSedeAmm) values (970, 1, @p0, @p0, @p1, @p2, 10000001, 10000001, 1001, @p3, @p4, @p3, @p4, @p5, 1, 1)"
+        Azienda.Sql(db, Riga, New Date(2025, 5, 6), 100, 31, 0, 80, "Banca per missione")
+        Azienda.Sql(db, Riga, New Date(2025, 5, 6), 640, 61, 80, 0, "Missione")
+        Azienda.Campo("VariabiliComuni", "NomeContabilità") = "partitadoppiaextra"
+        Azienda.Campo("VariabiliComuni", "Id_Progetto") = 0.0
+        Azienda.Campo("VariabiliComuni", "Id_Fornitore") = 0.0
+        Dim f = Apri("MovimentiFiltri_PdExtra")
+        Controllo(f, "DataInizio").Text = "01/01/2025"
+        Controllo(f, "DataFine").Text = "31/12/2025"
+        Scegli(f, "DataConti", 61)
+        Clic(f, "Command2")
+        Dim griglia = CType(Controllo(f, "DataGrid1"), DataGridView)
+        Assert.Equal({"Missione"}, griglia.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow AndAlso CInt(r.Cells("NumeroTransazione").Value) = 970).Select(Function(r) CStr(r.Cells("Description").Value)))
+        For Each maschera In {f, Apri("MovimentiFiltri_Pd"), Apri("EsportaInExcel")}
+            Dim contatti = CType(Controllo(maschera, "DataContatti"), ComboBox)
+            Azienda.ModaliChiuse(Sub() Azienda.Evento(contatti, "OnKeyUp", New KeyEventArgs(Keys.F9)))
+            Assert.Contains("Hotel Sole H61", contatti.Items.Cast(Of Object).Select(Function(i) contatti.GetItemText(i)))
+        Next
+    End Sub
+
     ''' <summary>The correction (Correggi_Contabilità) of the second transaction of a split of 2025 (a
     ''' year the closing test leaves open) whose origin holds two rows of the split account: the
     ''' correction of a split over several rows (M_RipartisciCorMR) opens with its controls and shows
