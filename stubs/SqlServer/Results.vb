@@ -32,13 +32,13 @@ Public Class Column
     Public Shared Function FromDecl(name As String, decl As String) As Column
         If String.IsNullOrEmpty(decl) Then Return Nothing
         Dim d = decl.ToLowerInvariant().Replace("[", "").Replace("]", "").Trim()
-        If d.EndsWith(" text") Then d = d.Substring(0, d.Length - 5)
         Dim args As String() = {}
         Dim p = d.IndexOf("("c)
         If p >= 0 Then
             args = d.Substring(p + 1).TrimEnd(")"c, " "c).Split(","c)
             d = d.Substring(0, p).Trim()
         End If
+        If d.EndsWith(" text") OrElse d.EndsWith(" real") Then d = d.Substring(0, d.Length - 5)
         Dim c As New Column With {.Name = name}
         Dim n = -2
         If args.Length > 0 Then

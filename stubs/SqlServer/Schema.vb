@@ -42,7 +42,9 @@ Public Class TableDef
     End Function
 
     ''' One column as SQLite declares it. A datetime keeps its T-SQL name with " text" after it, so SQLite
-    ''' keeps its values as text (a date such as '20240229' must not become a number).
+    ''' keeps its values as text (a date such as '20240229' must not become a number); a decimal or money one
+    ''' " real" after its name ("decimal real(18,2)"), so SQLite keeps 30.00 as a float and 30.00 / 100
+    ''' divides as decimals, as in T-SQL.
     Public Function ColumnSql(c As ColDef) As String
         Dim ident = Columns.FirstOrDefault(Function(x) x.Identity)
         Dim tablePk = Keys.FirstOrDefault(Function(k) k.Primary)
@@ -52,12 +54,13 @@ Public Class TableDef
         ElseIf c.Computed IsNot Nothing Then
             sb.Append(" AS (" & c.Computed & ")")
         Else
-            sb.Append(" " & c.Type & If(c.Type.Contains("date") AndAlso Not c.Type.EndsWith(" text"), " text", ""))
+            Dim col = Column.FromDecl("", c.Type)
+            Dim real = col IsNot Nothing AndAlso (col.Kind = ColKind.Dec OrElse col.Kind = ColKind.Money) AndAlso Not c.Type.Contains(" real")
+            sb.Append(" " & If(real, Text.RegularExpressions.Regex.Replace(c.Type, "^\w+", "$0 real"), c.Type) & If(c.Type.Contains("date") AndAlso Not c.Type.EndsWith(" text"), " text", ""))
             If c.NotNull Then sb.Append(" NOT NULL")
             If c.PrimaryKey AndAlso ident Is Nothing AndAlso tablePk Is Nothing Then sb.Append(" PRIMARY KEY")
             If c.Unique OrElse (c.PrimaryKey AndAlso (ident IsNot Nothing OrElse tablePk IsNot Nothing)) Then sb.Append(" UNIQUE")
             If c.DefaultSql IsNot Nothing Then sb.Append(" DEFAULT (" & c.DefaultSql & ")")
-            Dim col = Column.FromDecl("", c.Type)
             If col IsNot Nothing AndAlso col.Kind = ColKind.Text Then sb.Append(" COLLATE " & If(c.Collate, "NOCASE"))
         End If
         Return sb.ToString()

@@ -160,8 +160,8 @@ Partial Public Class Session
             Case ColKind.Int : Return If(c.Size = 8, "bigint", If(c.Size = 2, "smallint", If(c.Size = 1, "tinyint", "int")))
             Case ColKind.Bit : Return "bit"
             Case ColKind.Float : Return If(c.Size = 4, "real", "float")
-            Case ColKind.Money : Return "money"
-            Case ColKind.Dec : Return "decimal(" & c.Precision & "," & c.Scale & ")"
+            Case ColKind.Money : Return "money real"
+            Case ColKind.Dec : Return "decimal real(" & c.Precision & "," & c.Scale & ")"
             Case ColKind.DateTime : Return "datetime text"
             Case ColKind.Text : Return If(c.Size < 0, "nvarchar(2147483647)", "nvarchar(" & c.Size & ")") & " COLLATE NOCASE"
             Case ColKind.Binary : Return If(c.Size < 0, "varbinary(2147483647)", "varbinary(" & c.Size & ")")
