@@ -37,6 +37,9 @@ Public Class Recordset
     ''' many of them the rows carry, hidden, after the selected fields.</summary>
     Private mKeys As List(Of String)
     Private mHidden As Integer
+    ''' <summary>Read-only as asked, or because its rows are no table rows (DISTINCT, GROUP BY, UNION,
+    ''' aggregates): ADO on SQL Server opens a keyset cursor over those read-only.</summary>
+    Private mReadOnly As Boolean
     Private mFields As New Fields(Me)
 
     Public Property ActiveConnection As Object
@@ -151,11 +154,10 @@ Public Class Recordset
     End Function
 
     ''' <summary>The SELECT with the base table's key columns added after its own, as ADO fetches them
-    ''' with the rows to find the current row again; as it is where the table has no key or the rows
-    ''' are no table rows (DISTINCT, GROUP BY, UNION, aggregates).</summary>
+    ''' with the rows to find the current row again; as it is where the table has no key.</summary>
     Private Function WithKeys(sql As String) As String
         Dim at = FromAt(sql)
-        If at < 0 OrElse Regex.IsMatch(Outer(sql), "\b(distinct|group\s+by|having|union|except|intersect|into)\b|\b(sum|count|min|max|avg)\s*\(", RegexOptions.IgnoreCase) Then Return sql
+        If at < 0 Then Return sql
         LearnBase()
         If mKeys.Count = 0 Then Return sql
         ' The keys are read through the table's alias where the FROM gives one.
@@ -179,10 +181,11 @@ Public Class Recordset
         mBaseCols = Nothing
         mIdentity = Nothing
         mHidden = 0
+        mReadOnly = LockType = LockTypeEnum.adLockReadOnly OrElse FromAt(sql) >= 0 AndAlso Regex.IsMatch(Outer(sql), "\b(distinct|group\s+by|having|union|except|intersect|into)\b|\b(sum|count|min|max|avg)\s*\(", RegexOptions.IgnoreCase)
         Dim table As DataTable = Nothing
         Dim affected As Integer
         Try
-            Using cmd = cn.NewCommand(If(mBase IsNot Nothing AndAlso LockType <> LockTypeEnum.adLockReadOnly, WithKeys(sql), sql), timeout)
+            Using cmd = cn.NewCommand(If(mBase IsNot Nothing AndAlso Not mReadOnly, WithKeys(sql), sql), timeout)
                 If setup IsNot Nothing Then setup(cmd)
                 Using rd = cmd.ExecuteReader()
                     Do
@@ -365,19 +368,21 @@ Public Class Recordset
 
     Friend Sub SetValue(i As Integer, value As Object)
         Dim row = CurrentRow()
-        If LockType = LockTypeEnum.adLockReadOnly Then Throw AdoError.Create(AdoError.NotAllowed)
         Dim f = TryCast(value, Field)
         If f IsNot Nothing Then value = f.Value
         If value Is Nothing Then value = DBNull.Value
-        Dim code = Type.GetTypeCode(mTable.Columns(i).DataType)
-        ' A field given back its own value (a ByRef argument's copy-back) leaves nothing to write.
-        If mNew Is Nothing AndAlso row(i).Equals(value) Then Return
+        Dim t = mTable.Columns(i).DataType
+        Dim code = Type.GetTypeCode(t)
         Try
             ' Text set into a number, date or bit field is read as ADO reads it, in the user's locale
             ' ("1.500,00" is 1500 in Italy).
-            If TypeOf value Is String AndAlso code <> TypeCode.String AndAlso code <> TypeCode.Object Then value = CompilerServices.Conversions.ChangeType(value, mTable.Columns(i).DataType)
+            If TypeOf value Is String AndAlso code <> TypeCode.String AndAlso code <> TypeCode.Object Then value = CompilerServices.Conversions.ChangeType(value, t)
+            ' A field given back its own value, the same once in the field's type (a ByRef argument's
+            ' copy-back: "2" or 2.0 into 2), leaves nothing to write.
+            If mNew Is Nothing AndAlso row(i).Equals(If(IsDBNull(value) OrElse code = TypeCode.Object, value, Convert.ChangeType(value, t))) Then Return
+            If mReadOnly Then Throw AdoError.Create(AdoError.NotAllowed)
             row(i) = value
-        Catch ex As Exception
+        Catch ex As Exception When Not TypeOf ex Is COMException
             Throw AdoError.Create(AdoError.Failed, "Multiple-step operation generated errors. Check each status value.")
         End Try
         If Not mEdited.Contains(i) Then mEdited.Add(i)
@@ -407,7 +412,7 @@ Public Class Recordset
 
     Public Sub AddNew(Optional FieldList As Object = Nothing, Optional Values As Object = Nothing)
         CheckOpen()
-        If LockType = LockTypeEnum.adLockReadOnly Then Throw AdoError.Create(AdoError.NotAllowed)
+        If mReadOnly Then Throw AdoError.Create(AdoError.NotAllowed)
         If EditPending Then Update()
         mNew = mTable.NewRow()
         mEdited.Clear()
@@ -450,7 +455,7 @@ Public Class Recordset
             Return
         End If
         Dim row = CurrentRow()
-        If LockType = LockTypeEnum.adLockReadOnly Then Throw AdoError.Create(AdoError.NotAllowed)
+        If mReadOnly Then Throw AdoError.Create(AdoError.NotAllowed)
         ' The row's pending edits go with it, as in ADO.
         CancelUpdate()
         Dim cmd = NewWriteCommand("")
