@@ -606,9 +606,9 @@ Etchk_Keys:
 					Else
 						rrcd11.Fields("importodepositi").Value = Math.Round(DataGrid2.Rows(C_rig).Cells("dare").Value, 2)
 						rrcd11.Fields("eurodepositi").Value = _
-						  F_CambioInforEuro(rrcd11.Fields("importodepositi").Value, rrcd11.Fields("DataReport").Value, _
+						  F_CambioInforEuro((rrcd11.Fields("importodepositi").Value), rrcd11.Fields("DataReport").Value, _
 						  DataGrid2.Rows(C_rig).Cells("Curr").Value)
-						rrcd11.Fields("europrelievi").Value = F_CambioInforEuro(rrcd11.Fields("importoprelievi").Value, rrcd11.Fields("DataReport").Value, _
+						rrcd11.Fields("europrelievi").Value = F_CambioInforEuro((rrcd11.Fields("importoprelievi").Value), rrcd11.Fields("DataReport").Value, _
 				 DataGrid2.Rows(C_rig).Cells("Curr").Value)
 					End If
 
@@ -785,9 +785,9 @@ Etchk_Keys:
 						End If
 
 						rrcd11.Fields("eurodepositi").Value = _
-						  F_CambioInforEuro(rrcd11.Fields("importodepositi").Value, rrcd11.Fields("DataReport").Value, _
+						  F_CambioInforEuro((rrcd11.Fields("importodepositi").Value), rrcd11.Fields("DataReport").Value, _
 						  DataGrid2.Rows(C_rig).Cells("Curr").Value)
-						rrcd11.Fields("europrelievi").Value = F_CambioInforEuro(rrcd11.Fields("importoprelievi").Value, rrcd11.Fields("DataReport").Value, _
+						rrcd11.Fields("europrelievi").Value = F_CambioInforEuro((rrcd11.Fields("importoprelievi").Value), rrcd11.Fields("DataReport").Value, _
 				 DataGrid2.Rows(C_rig).Cells("Curr").Value)
 					End If
 					If rrcd11.Fields("europrelievi").Value < 0 Then

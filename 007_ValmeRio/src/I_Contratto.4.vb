@@ -84,7 +84,7 @@ Partial Class I_Contratto
 
                 ' Converts the value just stored in importodepositi, which is the entered amount
                 ' with its sign, before any side swap.
-                rrcd4.Fields("eurodepositi").Value = F_CambioInforEuro(rrcd4.Fields("importodepositi").Value, CDate(Data.Text), Trim(DataCombo3.Text))
+                rrcd4.Fields("eurodepositi").Value = F_CambioInforEuro((rrcd4.Fields("importodepositi").Value), CDate(Data.Text), Trim(DataCombo3.Text))
                 rrcd4.Fields("europrelievi").Value = 0
 
             End If
@@ -188,7 +188,7 @@ Partial Class I_Contratto
                 rrcd4.Fields("eurodepositi").Value = 0
                 ' On this side the euro value comes from importoprelievi, the column that holds
                 ' the entered amount.
-                rrcd4.Fields("europrelievi").Value = F_CambioInforEuro(rrcd4.Fields("importoprelievi").Value, CDate(Data.Text), Trim(DataCombo3.Text))
+                rrcd4.Fields("europrelievi").Value = F_CambioInforEuro((rrcd4.Fields("importoprelievi").Value), CDate(Data.Text), Trim(DataCombo3.Text))
 
             End If
 
@@ -275,7 +275,7 @@ Partial Class I_Contratto
                 rrcd4.Fields("eurodepositi").Value = 0
                 ' Converts the signed entered amount from importoprelievi. A negative result is
                 ' moved to eurodepositi by the checks below.
-                rrcd4.Fields("europrelievi").Value = F_CambioInforEuro(rrcd4.Fields("importoprelievi").Value, CDate(Data.Text), Trim(DataCombo3.Text))
+                rrcd4.Fields("europrelievi").Value = F_CambioInforEuro((rrcd4.Fields("importoprelievi").Value), CDate(Data.Text), Trim(DataCombo3.Text))
 
             End If
 
@@ -349,7 +349,7 @@ Partial Class I_Contratto
                 rrcd4.Fields("importoprelievi").Value = 0
 
                 ' Euro value for the Avere side, taken from importodepositi before any swap.
-                rrcd4.Fields("eurodepositi").Value = F_CambioInforEuro(rrcd4.Fields("importodepositi").Value, CDate(Data.Text), Trim(DataCombo3.Text))
+                rrcd4.Fields("eurodepositi").Value = F_CambioInforEuro((rrcd4.Fields("importodepositi").Value), CDate(Data.Text), Trim(DataCombo3.Text))
                 rrcd4.Fields("europrelievi").Value = 0
 
             End If
@@ -432,7 +432,7 @@ Partial Class I_Contratto
                 rrcd4.Fields("importoprelievi").Value = ContributoOngV.Text
 
                 rrcd4.Fields("eurodepositi").Value = 0
-                rrcd4.Fields("europrelievi").Value = F_CambioInforEuro(rrcd4.Fields("importoprelievi").Value, CDate(Data.Text), Trim(DataCombo3.Text))
+                rrcd4.Fields("europrelievi").Value = F_CambioInforEuro((rrcd4.Fields("importoprelievi").Value), CDate(Data.Text), Trim(DataCombo3.Text))
 
             End If
 
@@ -504,7 +504,7 @@ Partial Class I_Contratto
                 rrcd4.Fields("importodepositi").Value = ContributoOngV.Text
                 rrcd4.Fields("importoprelievi").Value = 0
 
-                rrcd4.Fields("eurodepositi").Value = F_CambioInforEuro(rrcd4.Fields("importodepositi").Value, CDate(Data.Text), Trim(DataCombo3.Text))
+                rrcd4.Fields("eurodepositi").Value = F_CambioInforEuro((rrcd4.Fields("importodepositi").Value), CDate(Data.Text), Trim(DataCombo3.Text))
                 rrcd4.Fields("europrelievi").Value = 0
 
             End If
@@ -593,7 +593,7 @@ Partial Class I_Contratto
 
                 rrcd4.Fields("eurodepositi").Value = 0
                 ' Converts the signed entered amount from importoprelievi before the side swap.
-                rrcd4.Fields("europrelievi").Value = F_CambioInforEuro(rrcd4.Fields("importoprelievi").Value, CDate(Data.Text), Trim(DataCombo3.Text))
+                rrcd4.Fields("europrelievi").Value = F_CambioInforEuro((rrcd4.Fields("importoprelievi").Value), CDate(Data.Text), Trim(DataCombo3.Text))
 
             End If
 
@@ -679,7 +679,7 @@ Partial Class I_Contratto
                 rrcd4.Fields("importoprelievi").Value = 0
 
                 ' Euro value for the Avere side, taken from importodepositi before any swap.
-                rrcd4.Fields("eurodepositi").Value = F_CambioInforEuro(rrcd4.Fields("importodepositi").Value, CDate(Data.Text), Trim(DataCombo3.Text))
+                rrcd4.Fields("eurodepositi").Value = F_CambioInforEuro((rrcd4.Fields("importodepositi").Value), CDate(Data.Text), Trim(DataCombo3.Text))
                 rrcd4.Fields("europrelievi").Value = 0
 
             End If
@@ -772,7 +772,7 @@ Partial Class I_Contratto
 
                 rrcd4.Fields("eurodepositi").Value = 0
                 ' Converts the signed entered amount from importoprelievi before the side swap.
-                rrcd4.Fields("europrelievi").Value = F_CambioInforEuro(rrcd4.Fields("importoprelievi").Value, CDate(Data.Text), Trim(DataCombo3.Text))
+                rrcd4.Fields("europrelievi").Value = F_CambioInforEuro((rrcd4.Fields("importoprelievi").Value), CDate(Data.Text), Trim(DataCombo3.Text))
 
             End If
 
@@ -854,7 +854,7 @@ Partial Class I_Contratto
                 rrcd4.Fields("importoprelievi").Value = 0
 
                 ' Euro value for the Avere side, taken from importodepositi before any swap.
-                rrcd4.Fields("eurodepositi").Value = F_CambioInforEuro(rrcd4.Fields("importodepositi").Value, CDate(Data.Text), Trim(DataCombo3.Text))
+                rrcd4.Fields("eurodepositi").Value = F_CambioInforEuro((rrcd4.Fields("importodepositi").Value), CDate(Data.Text), Trim(DataCombo3.Text))
                 rrcd4.Fields("europrelievi").Value = 0
 
             End If

@@ -1034,17 +1034,17 @@ PROSSIMO:
 
                     ' F_CambioInforEuro is given the DataReport date, so the report-date rules
                     ' above also decide which rate is used.
-                    rrcd11.Fields("europrelievi").Value = F_CambioInforEuro(rrcd11.Fields("ImportoPrelievi").Value, rrcd11.Fields("DataReport").Value, ValutaCaricata)
+                    rrcd11.Fields("europrelievi").Value = F_CambioInforEuro((rrcd11.Fields("ImportoPrelievi").Value), rrcd11.Fields("DataReport").Value, ValutaCaricata)
 
-                    rrcd11.Fields("eurodepositi").Value = F_CambioInforEuro(rrcd11.Fields("ImportoDepositi").Value, rrcd11.Fields("DataReport").Value, ValutaCaricata)
+                    rrcd11.Fields("eurodepositi").Value = F_CambioInforEuro((rrcd11.Fields("ImportoDepositi").Value), rrcd11.Fields("DataReport").Value, ValutaCaricata)
 
                 Else
                     rrcd11.Fields("ImportoDepositi").Value = 0
                     rrcd11.Fields("ImportoPrelievi").Value = DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("Expenses").Value * (-1)
 
-                    rrcd11.Fields("europrelievi").Value = F_CambioInforEuro(rrcd11.Fields("ImportoPrelievi").Value, rrcd11.Fields("DataReport").Value, ValutaCaricata)
+                    rrcd11.Fields("europrelievi").Value = F_CambioInforEuro((rrcd11.Fields("ImportoPrelievi").Value), rrcd11.Fields("DataReport").Value, ValutaCaricata)
 
-                    rrcd11.Fields("eurodepositi").Value = F_CambioInforEuro(rrcd11.Fields("ImportoDepositi").Value, rrcd11.Fields("DataReport").Value, ValutaCaricata)
+                    rrcd11.Fields("eurodepositi").Value = F_CambioInforEuro((rrcd11.Fields("ImportoDepositi").Value), rrcd11.Fields("DataReport").Value, ValutaCaricata)
                 End If
             End If
             '
@@ -1103,16 +1103,16 @@ PROSSIMO:
                     rrcd11.Fields("ImportoDepositi").Value = 0
                     rrcd11.Fields("ImportoPrelievi").Value = DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("Expenses").Value
 
-                    rrcd11.Fields("europrelievi").Value = F_CambioInforEuro(rrcd11.Fields("ImportoPrelievi").Value, rrcd11.Fields("DataReport").Value, ValutaCaricata)
+                    rrcd11.Fields("europrelievi").Value = F_CambioInforEuro((rrcd11.Fields("ImportoPrelievi").Value), rrcd11.Fields("DataReport").Value, ValutaCaricata)
 
-                    rrcd11.Fields("eurodepositi").Value = F_CambioInforEuro(rrcd11.Fields("ImportoDepositi").Value, rrcd11.Fields("DataReport").Value, ValutaCaricata)
+                    rrcd11.Fields("eurodepositi").Value = F_CambioInforEuro((rrcd11.Fields("ImportoDepositi").Value), rrcd11.Fields("DataReport").Value, ValutaCaricata)
                 Else
                     rrcd11.Fields("ImportoDepositi").Value = (DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("Expenses").Value) * (-1)
                     rrcd11.Fields("ImportoPrelievi").Value = 0
 
-                    rrcd11.Fields("europrelievi").Value = F_CambioInforEuro(rrcd11.Fields("ImportoPrelievi").Value, rrcd11.Fields("DataReport").Value, ValutaCaricata)
+                    rrcd11.Fields("europrelievi").Value = F_CambioInforEuro((rrcd11.Fields("ImportoPrelievi").Value), rrcd11.Fields("DataReport").Value, ValutaCaricata)
 
-                    rrcd11.Fields("eurodepositi").Value = F_CambioInforEuro(rrcd11.Fields("ImportoDepositi").Value, rrcd11.Fields("DataReport").Value, ValutaCaricata)
+                    rrcd11.Fields("eurodepositi").Value = F_CambioInforEuro((rrcd11.Fields("ImportoDepositi").Value), rrcd11.Fields("DataReport").Value, ValutaCaricata)
 
                 End If
             End If

@@ -118,10 +118,10 @@ Partial Friend Class M_Partitadoppia_RipartisciPatr
         Else
             rrcd1.Fields("importodepositi").Value = FormatNumber(Importo.Text(), 2)
             rrcd1.Fields("importoprelievi").Value = 0
-            rrcd1.Fields("europrelievi").Value = F_CambioInforEuro(rrcd1.Fields("importoprelievi").Value, CDate(DatareportOrigine.Text), ValutaOrigine.Text)
+            rrcd1.Fields("europrelievi").Value = F_CambioInforEuro((rrcd1.Fields("importoprelievi").Value), CDate(DatareportOrigine.Text), ValutaOrigine.Text)
             ' The exchange rate is taken at the origin report date (DatareportOrigine), not at
             ' Data_report.
-            rrcd1.Fields("eurodepositi").Value = F_CambioInforEuro(rrcd1.Fields("importodepositi").Value, CDate(DatareportOrigine.Text), ValutaOrigine.Text)
+            rrcd1.Fields("eurodepositi").Value = F_CambioInforEuro((rrcd1.Fields("importodepositi").Value), CDate(DatareportOrigine.Text), ValutaOrigine.Text)
         End If
 
         ' Each depositi/prelievi pair must hold only non-negative values, so a negative value

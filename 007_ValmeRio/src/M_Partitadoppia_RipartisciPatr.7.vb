@@ -97,8 +97,8 @@ Partial Class M_Partitadoppia_RipartisciPatr
                 ' zero side is converted too, so both euro columns are set.
                 rrcd4.Fields("importodepositi").Value = AvereOrigine.Text
                 rrcd4.Fields("importoprelievi").Value = 0
-                rrcd4.Fields("europrelievi").Value = F_CambioInforEuro(rrcd4.Fields("importoprelievi").Value, DatareportOrigine.Text, ValutaOrigine.Text)
-                rrcd4.Fields("eurodepositi").Value = F_CambioInforEuro(rrcd4.Fields("importodepositi").Value, DatareportOrigine.Text, ValutaOrigine.Text)
+                rrcd4.Fields("europrelievi").Value = F_CambioInforEuro((rrcd4.Fields("importoprelievi").Value), DatareportOrigine.Text, ValutaOrigine.Text)
+                rrcd4.Fields("eurodepositi").Value = F_CambioInforEuro((rrcd4.Fields("importodepositi").Value), DatareportOrigine.Text, ValutaOrigine.Text)
             End If
         Else
             If IsNt(DareOrigine.Text) = False Then
@@ -116,8 +116,8 @@ Partial Class M_Partitadoppia_RipartisciPatr
                     rrcd4.Fields("importodepositi").Value = 0
                     rrcd4.Fields("importoprelievi").Value = DareOrigine.Text
 
-                    rrcd4.Fields("europrelievi").Value = F_CambioInforEuro(rrcd4.Fields("importoprelievi").Value, DatareportOrigine.Text, ValutaOrigine.Text)
-                    rrcd4.Fields("eurodepositi").Value = F_CambioInforEuro(rrcd4.Fields("importodepositi").Value, DatareportOrigine.Text, ValutaOrigine.Text)
+                    rrcd4.Fields("europrelievi").Value = F_CambioInforEuro((rrcd4.Fields("importoprelievi").Value), DatareportOrigine.Text, ValutaOrigine.Text)
+                    rrcd4.Fields("eurodepositi").Value = F_CambioInforEuro((rrcd4.Fields("importodepositi").Value), DatareportOrigine.Text, ValutaOrigine.Text)
 
                 End If
 
@@ -205,8 +205,8 @@ Partial Class M_Partitadoppia_RipartisciPatr
 
                 rrcd4.Fields("importodepositi").Value = 0
                 rrcd4.Fields("importoprelievi").Value = AvereOrigine.Text
-                rrcd4.Fields("europrelievi").Value = F_CambioInforEuro(rrcd4.Fields("importoprelievi").Value, DatareportOrigine.Text, ValutaOrigine.Text)
-                rrcd4.Fields("eurodepositi").Value = F_CambioInforEuro(rrcd4.Fields("importodepositi").Value, DatareportOrigine.Text, ValutaOrigine.Text)
+                rrcd4.Fields("europrelievi").Value = F_CambioInforEuro((rrcd4.Fields("importoprelievi").Value), DatareportOrigine.Text, ValutaOrigine.Text)
+                rrcd4.Fields("eurodepositi").Value = F_CambioInforEuro((rrcd4.Fields("importodepositi").Value), DatareportOrigine.Text, ValutaOrigine.Text)
             End If
         Else
             If IsNt(DareOrigine.Text) = False Then
@@ -224,8 +224,8 @@ Partial Class M_Partitadoppia_RipartisciPatr
                     rrcd4.Fields("importodepositi").Value = DareOrigine.Text
                     rrcd4.Fields("importoprelievi").Value = 0
 
-                    rrcd4.Fields("europrelievi").Value = F_CambioInforEuro(rrcd4.Fields("importoprelievi").Value, DatareportOrigine.Text, ValutaOrigine.Text)
-                    rrcd4.Fields("eurodepositi").Value = F_CambioInforEuro(rrcd4.Fields("importodepositi").Value, DatareportOrigine.Text, ValutaOrigine.Text)
+                    rrcd4.Fields("europrelievi").Value = F_CambioInforEuro((rrcd4.Fields("importoprelievi").Value), DatareportOrigine.Text, ValutaOrigine.Text)
+                    rrcd4.Fields("eurodepositi").Value = F_CambioInforEuro((rrcd4.Fields("importodepositi").Value), DatareportOrigine.Text, ValutaOrigine.Text)
 
                 End If
 

@@ -34,8 +34,8 @@ Partial Friend Class M_Partitadoppia_RipartisciPatr
                 ' The conversion takes its date and currency from the form text boxes, not from
                 ' rrcd0. CDate raises an error on text that is not a date, and no error handling
                 ' is active yet at this point.
-                rrcd4!europrelievi = F_CambioInforEuro(rrcd4!importoprelievi, CDate(DatareportOrigine.Text), ValutaOrigine.Text)
-                rrcd4!eurodepositi = F_CambioInforEuro(rrcd4!importodepositi, CDate(DatareportOrigine.Text), ValutaOrigine.Text)
+                rrcd4!europrelievi = F_CambioInforEuro((rrcd4!importoprelievi), CDate(DatareportOrigine.Text), ValutaOrigine.Text)
+                rrcd4!eurodepositi = F_CambioInforEuro((rrcd4!importodepositi), CDate(DatareportOrigine.Text), ValutaOrigine.Text)
             End If
         Else
             If IsNt(DareOrigine.Text) = False Then
@@ -49,8 +49,8 @@ Partial Friend Class M_Partitadoppia_RipartisciPatr
                     rrcd4!importodepositi = rrcd0!eurodepositi
                     rrcd4!importoprelievi = 0
 
-                    rrcd4!europrelievi = F_CambioInforEuro(rrcd4!importoprelievi, CDate(DatareportOrigine.Text), ValutaOrigine.Text)
-                    rrcd4!eurodepositi = F_CambioInforEuro(rrcd4!importodepositi, CDate(DatareportOrigine.Text), ValutaOrigine.Text)
+                    rrcd4!europrelievi = F_CambioInforEuro((rrcd4!importoprelievi), CDate(DatareportOrigine.Text), ValutaOrigine.Text)
+                    rrcd4!eurodepositi = F_CambioInforEuro((rrcd4!importodepositi), CDate(DatareportOrigine.Text), ValutaOrigine.Text)
                 End If
 
             End If
@@ -141,8 +141,8 @@ Partial Friend Class M_Partitadoppia_RipartisciPatr
                 rrcd4!importodepositi = rrcd0!eurodepositi
                 rrcd4!importoprelievi = 0
 
-                rrcd4!europrelievi = F_CambioInforEuro(rrcd4!importoprelievi, CDate(DatareportOrigine.Text), ValutaOrigine.Text)
-                rrcd4!eurodepositi = F_CambioInforEuro(rrcd4!importodepositi, CDate(DatareportOrigine.Text), ValutaOrigine.Text)
+                rrcd4!europrelievi = F_CambioInforEuro((rrcd4!importoprelievi), CDate(DatareportOrigine.Text), ValutaOrigine.Text)
+                rrcd4!eurodepositi = F_CambioInforEuro((rrcd4!importodepositi), CDate(DatareportOrigine.Text), ValutaOrigine.Text)
             End If
         Else
             If IsNt(DareOrigine.Text) = False Then
@@ -156,8 +156,8 @@ Partial Friend Class M_Partitadoppia_RipartisciPatr
                     rrcd4!importodepositi = 0
                     rrcd4!importoprelievi = rrcd0!eurodepositi
 
-                    rrcd4!europrelievi = F_CambioInforEuro(rrcd4!importoprelievi, CDate(DatareportOrigine.Text), ValutaOrigine.Text)
-                    rrcd4!eurodepositi = F_CambioInforEuro(rrcd4!importodepositi, CDate(DatareportOrigine.Text), ValutaOrigine.Text)
+                    rrcd4!europrelievi = F_CambioInforEuro((rrcd4!importoprelievi), CDate(DatareportOrigine.Text), ValutaOrigine.Text)
+                    rrcd4!eurodepositi = F_CambioInforEuro((rrcd4!importodepositi), CDate(DatareportOrigine.Text), ValutaOrigine.Text)
                 End If
 
             End If

@@ -68,8 +68,8 @@ Partial Friend Class M_Partitadoppia_RipartisciPatr
                     Else
                         rrcd4.Fields("importodepositi").Value = 0
                         rrcd4.Fields("importoprelievi").Value = rrcd0.Fields.Item("eurodepositi").Value
-                        rrcd4.Fields("europrelievi").Value = F_CambioInforEuro(rrcd4.Fields.Item("importoprelievi").Value, CDate(DatareportOrigine.Text), ValutaOrigine.Text)
-                        rrcd4.Fields("eurodepositi").Value = F_CambioInforEuro(rrcd4.Fields.Item("importodepositi").Value, CDate(DatareportOrigine.Text), ValutaOrigine.Text)
+                        rrcd4.Fields("europrelievi").Value = F_CambioInforEuro((rrcd4.Fields.Item("importoprelievi").Value), CDate(DatareportOrigine.Text), ValutaOrigine.Text)
+                        rrcd4.Fields("eurodepositi").Value = F_CambioInforEuro((rrcd4.Fields.Item("importodepositi").Value), CDate(DatareportOrigine.Text), ValutaOrigine.Text)
                     End If
                 Else
                     If IsNt(DareOrigine.Text) = False Then
@@ -81,8 +81,8 @@ Partial Friend Class M_Partitadoppia_RipartisciPatr
                         Else
                             rrcd4.Fields("importodepositi").Value = rrcd0.Fields.Item("eurodepositi").Value
                             rrcd4.Fields("importoprelievi").Value = 0
-                            rrcd4.Fields("europrelievi").Value = F_CambioInforEuro(rrcd4.Fields.Item("importoprelievi").Value, CDate(DatareportOrigine.Text), ValutaOrigine.Text)
-                            rrcd4.Fields("eurodepositi").Value = F_CambioInforEuro(rrcd4.Fields.Item("importodepositi").Value, CDate(DatareportOrigine.Text), ValutaOrigine.Text)
+                            rrcd4.Fields("europrelievi").Value = F_CambioInforEuro((rrcd4.Fields.Item("importoprelievi").Value), CDate(DatareportOrigine.Text), ValutaOrigine.Text)
+                            rrcd4.Fields("eurodepositi").Value = F_CambioInforEuro((rrcd4.Fields.Item("importodepositi").Value), CDate(DatareportOrigine.Text), ValutaOrigine.Text)
                         End If
                     End If
                 End If
@@ -173,8 +173,8 @@ Partial Friend Class M_Partitadoppia_RipartisciPatr
                     Else
                         rrcd4.Fields("importodepositi").Value = rrcd0.Fields.Item("eurodepositi").Value
                         rrcd4.Fields("importoprelievi").Value = 0
-                        rrcd4.Fields("europrelievi").Value = F_CambioInforEuro(rrcd4.Fields.Item("importoprelievi").Value, CDate(DatareportOrigine.Text), ValutaOrigine.Text)
-                        rrcd4.Fields("eurodepositi").Value = F_CambioInforEuro(rrcd4.Fields.Item("importodepositi").Value, CDate(DatareportOrigine.Text), ValutaOrigine.Text)
+                        rrcd4.Fields("europrelievi").Value = F_CambioInforEuro((rrcd4.Fields.Item("importoprelievi").Value), CDate(DatareportOrigine.Text), ValutaOrigine.Text)
+                        rrcd4.Fields("eurodepositi").Value = F_CambioInforEuro((rrcd4.Fields.Item("importodepositi").Value), CDate(DatareportOrigine.Text), ValutaOrigine.Text)
                     End If
                 Else
                     If IsNt(DareOrigine.Text) = False Then
@@ -186,8 +186,8 @@ Partial Friend Class M_Partitadoppia_RipartisciPatr
                         Else
                             rrcd4.Fields("importodepositi").Value = 0
                             rrcd4.Fields("importoprelievi").Value = rrcd0.Fields.Item("eurodepositi").Value
-                            rrcd4.Fields("europrelievi").Value = F_CambioInforEuro(rrcd4.Fields.Item("importoprelievi").Value, CDate(DatareportOrigine.Text), ValutaOrigine.Text)
-                            rrcd4.Fields("eurodepositi").Value = F_CambioInforEuro(rrcd4.Fields.Item("importodepositi").Value, CDate(DatareportOrigine.Text), ValutaOrigine.Text)
+                            rrcd4.Fields("europrelievi").Value = F_CambioInforEuro((rrcd4.Fields.Item("importoprelievi").Value), CDate(DatareportOrigine.Text), ValutaOrigine.Text)
+                            rrcd4.Fields("eurodepositi").Value = F_CambioInforEuro((rrcd4.Fields.Item("importodepositi").Value), CDate(DatareportOrigine.Text), ValutaOrigine.Text)
                         End If
                     End If
                 End If

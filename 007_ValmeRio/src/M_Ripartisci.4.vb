@@ -298,8 +298,8 @@ Partial Friend Class M_Ripartisci
             rrcd1.Fields("importoprelievi").Value = 0
             ' importoprelievi was set to 0 just above, so this converts 0. The rate date is
             ' DatareportOrigine, not this line's own report date.
-            rrcd1.Fields("europrelievi").Value = F_CambioInforEuro(rrcd1.Fields("importoprelievi").Value, CDate(DatareportOrigine.Text), ValutaOrigine.Text)
-            rrcd1.Fields("eurodepositi").Value = F_CambioInforEuro(rrcd1.Fields("importodepositi").Value, CDate(DatareportOrigine.Text), ValutaOrigine.Text)
+            rrcd1.Fields("europrelievi").Value = F_CambioInforEuro((rrcd1.Fields("importoprelievi").Value), CDate(DatareportOrigine.Text), ValutaOrigine.Text)
+            rrcd1.Fields("eurodepositi").Value = F_CambioInforEuro((rrcd1.Fields("importodepositi").Value), CDate(DatareportOrigine.Text), ValutaOrigine.Text)
         End If
         ' An amount entered as negative is moved to the opposite column as a positive value, so
         ' neither column stays negative. For example, -50 in eurodepositi becomes europrelievi 50

@@ -103,8 +103,8 @@ Partial Friend Class M_RipartisciCor
 				rrcd4.Fields("importoprelievi").Value = rs.Fields("importodepositi").Value
 				' Non-euro amounts are converted with the transaction date and the currency shown
 				' in ValutaOrigine, after the swap.
-				rrcd4.Fields("europrelievi").Value = F_CambioInforEuro(rrcd4.Fields("importoprelievi").Value, rrcd4.Fields("dataTransazione").Value, ValutaOrigine.Text)
-				rrcd4.Fields("eurodepositi").Value = F_CambioInforEuro(rrcd4.Fields("importodepositi").Value, rrcd4.Fields("dataTransazione").Value, ValutaOrigine.Text)
+				rrcd4.Fields("europrelievi").Value = F_CambioInforEuro((rrcd4.Fields("importoprelievi").Value), rrcd4.Fields("dataTransazione").Value, ValutaOrigine.Text)
+				rrcd4.Fields("eurodepositi").Value = F_CambioInforEuro((rrcd4.Fields("importodepositi").Value), rrcd4.Fields("dataTransazione").Value, ValutaOrigine.Text)
 			End If
 			
 			' A negative amount moves to the other side as a positive value and replaces that
@@ -190,8 +190,8 @@ Partial Friend Class M_RipartisciCor
 			Else
 				rrcd4.Fields("importodepositi").Value = rs.Fields("importodepositi").Value
 				rrcd4.Fields("importoprelievi").Value = rs.Fields("importoprelievi").Value
-				rrcd4.Fields("europrelievi").Value = F_CambioInforEuro(rrcd4.Fields("importoprelievi").Value, rrcd4.Fields("dataTransazione").Value, ValutaOrigine.Text)
-				rrcd4.Fields("eurodepositi").Value = F_CambioInforEuro(rrcd4.Fields("importodepositi").Value, rrcd4.Fields("dataTransazione").Value, ValutaOrigine.Text)
+				rrcd4.Fields("europrelievi").Value = F_CambioInforEuro((rrcd4.Fields("importoprelievi").Value), rrcd4.Fields("dataTransazione").Value, ValutaOrigine.Text)
+				rrcd4.Fields("eurodepositi").Value = F_CambioInforEuro((rrcd4.Fields("importodepositi").Value), rrcd4.Fields("dataTransazione").Value, ValutaOrigine.Text)
 			End If
 			
 			If rrcd4.Fields("europrelievi").Value < 0 Then
@@ -345,8 +345,8 @@ Partial Friend Class M_RipartisciCor
 				Else
 					rrcd4.Fields("importodepositi").Value = rs.Fields("importoprelievi").Value
 					rrcd4.Fields("importoprelievi").Value = rs.Fields("importodepositi").Value
-					rrcd4.Fields("europrelievi").Value = F_CambioInforEuro(rrcd4.Fields("importoprelievi").Value, rrcd4.Fields("dataTransazione").Value, ValutaOrigine.Text)
-					rrcd4.Fields("eurodepositi").Value = F_CambioInforEuro(rrcd4.Fields("importodepositi").Value, rrcd4.Fields("dataTransazione").Value, ValutaOrigine.Text)
+					rrcd4.Fields("europrelievi").Value = F_CambioInforEuro((rrcd4.Fields("importoprelievi").Value), rrcd4.Fields("dataTransazione").Value, ValutaOrigine.Text)
+					rrcd4.Fields("eurodepositi").Value = F_CambioInforEuro((rrcd4.Fields("importodepositi").Value), rrcd4.Fields("dataTransazione").Value, ValutaOrigine.Text)
 				End If
 				
 				If rrcd4.Fields("europrelievi").Value < 0 Then
@@ -424,8 +424,8 @@ Partial Friend Class M_RipartisciCor
 				Else
 					rrcd4.Fields("importodepositi").Value = rs.Fields("importodepositi").Value
 					rrcd4.Fields("importoprelievi").Value = rs.Fields("importoprelievi").Value
-					rrcd4.Fields("europrelievi").Value = F_CambioInforEuro(rrcd4.Fields("importoprelievi").Value, rrcd4.Fields("dataTransazione").Value, ValutaOrigine.Text)
-					rrcd4.Fields("eurodepositi").Value = F_CambioInforEuro(rrcd4.Fields("importodepositi").Value, rrcd4.Fields("dataTransazione").Value, ValutaOrigine.Text)
+					rrcd4.Fields("europrelievi").Value = F_CambioInforEuro((rrcd4.Fields("importoprelievi").Value), rrcd4.Fields("dataTransazione").Value, ValutaOrigine.Text)
+					rrcd4.Fields("eurodepositi").Value = F_CambioInforEuro((rrcd4.Fields("importodepositi").Value), rrcd4.Fields("dataTransazione").Value, ValutaOrigine.Text)
 				End If
 				
 				If rrcd4.Fields("europrelievi").Value < 0 Then
