@@ -67,7 +67,7 @@ Partial Friend Class M_Partitadoppia_RipartisciPatr
                         rrcd4.Fields("europrelievi").Value = rrcd0.Fields.Item("eurodepositi").Value
                     Else
                         rrcd4.Fields("importodepositi").Value = 0
-                        rrcd4.Fields("importoprelievi").Value = rrcd0.Fields.Item("eurodepositi").Value
+                        rrcd4.Fields("importoprelievi").Value = rrcd0.Fields.Item("importodepositi").Value
                         rrcd4.Fields("europrelievi").Value = F_CambioInforEuro((rrcd4.Fields.Item("importoprelievi").Value), CDate(DatareportOrigine.Text), ValutaOrigine.Text)
                         rrcd4.Fields("eurodepositi").Value = F_CambioInforEuro((rrcd4.Fields.Item("importodepositi").Value), CDate(DatareportOrigine.Text), ValutaOrigine.Text)
                     End If
@@ -79,7 +79,7 @@ Partial Friend Class M_Partitadoppia_RipartisciPatr
                             rrcd4.Fields("eurodepositi").Value = rrcd0.Fields.Item("eurodepositi").Value
                             rrcd4.Fields("europrelievi").Value = 0
                         Else
-                            rrcd4.Fields("importodepositi").Value = rrcd0.Fields.Item("eurodepositi").Value
+                            rrcd4.Fields("importodepositi").Value = rrcd0.Fields.Item("importodepositi").Value
                             rrcd4.Fields("importoprelievi").Value = 0
                             rrcd4.Fields("europrelievi").Value = F_CambioInforEuro((rrcd4.Fields.Item("importoprelievi").Value), CDate(DatareportOrigine.Text), ValutaOrigine.Text)
                             rrcd4.Fields("eurodepositi").Value = F_CambioInforEuro((rrcd4.Fields.Item("importodepositi").Value), CDate(DatareportOrigine.Text), ValutaOrigine.Text)
@@ -171,7 +171,7 @@ Partial Friend Class M_Partitadoppia_RipartisciPatr
                         rrcd4.Fields("eurodepositi").Value = rrcd0.Fields.Item("eurodepositi").Value
                         rrcd4.Fields("europrelievi").Value = 0
                     Else
-                        rrcd4.Fields("importodepositi").Value = rrcd0.Fields.Item("eurodepositi").Value
+                        rrcd4.Fields("importodepositi").Value = rrcd0.Fields.Item("importodepositi").Value
                         rrcd4.Fields("importoprelievi").Value = 0
                         rrcd4.Fields("europrelievi").Value = F_CambioInforEuro((rrcd4.Fields.Item("importoprelievi").Value), CDate(DatareportOrigine.Text), ValutaOrigine.Text)
                         rrcd4.Fields("eurodepositi").Value = F_CambioInforEuro((rrcd4.Fields.Item("importodepositi").Value), CDate(DatareportOrigine.Text), ValutaOrigine.Text)
@@ -185,7 +185,7 @@ Partial Friend Class M_Partitadoppia_RipartisciPatr
                             rrcd4.Fields("europrelievi").Value = rrcd0.Fields.Item("eurodepositi").Value
                         Else
                             rrcd4.Fields("importodepositi").Value = 0
-                            rrcd4.Fields("importoprelievi").Value = rrcd0.Fields.Item("eurodepositi").Value
+                            rrcd4.Fields("importoprelievi").Value = rrcd0.Fields.Item("importodepositi").Value
                             rrcd4.Fields("europrelievi").Value = F_CambioInforEuro((rrcd4.Fields.Item("importoprelievi").Value), CDate(DatareportOrigine.Text), ValutaOrigine.Text)
                             rrcd4.Fields("eurodepositi").Value = F_CambioInforEuro((rrcd4.Fields.Item("importodepositi").Value), CDate(DatareportOrigine.Text), ValutaOrigine.Text)
                         End If
