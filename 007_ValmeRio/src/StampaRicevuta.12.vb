@@ -371,9 +371,9 @@ Partial Module StampaRicevuta
             StringaLoco = vbCrLf & StringaLoco & " AND (" & NomeContabilità & ".IdSede = c.IdSede )"
 
             StringaLoco = vbCrLf & StringaLoco & " " & "))"
-            StringaLoco = vbCrLf & StringaLoco & ")"
 
         End If
+        StringaLoco = vbCrLf & StringaLoco & ")"
 
     End Function
 

@@ -4,13 +4,12 @@ Imports Xunit
 Partial Public Class ModelliExcelTests
     ''' <summary>Utilities > Command9 (PreparaFilesExcel) on a project with a posting, the year confirmed
     ''' with Enter: the spending pass over its GROUP BY recordset ends with the account's spending in one
-    ''' summary row (the ByRef copy-backs into the recordset's fields kept it turning), and the export
+    ''' summary row (the ByRef copy-backs into the recordset's fields kept it turning, as did the view
+    ''' StringaLoco left unclosed for a project with no office abroad), and the export
     ''' writes its workbook.</summary>
     <Fact>
     Public Sub LEsportazionePerProgettoFinisceEScriveIlFile()
         Azienda.Sql(Ditta.Db, "update progetti set Description = @p0, IdDateStart = @p1, IdDateProroga = @p2 where ID = 10000002", "Pozzi", New Date(2024, 1, 1), New Date(2024, 12, 31))
-        ' A project of an office abroad (progettitermine.IDstato 2), as StringaLoco closes its view's WHERE only for those.
-        Azienda.Sql(Ditta.Db, "insert into progettitermine (ID, IDstato) values (10000002, 2)")
         Azienda.Sql(Ditta.Db, "insert into conti (IdConto, NomeConto, ContoReport, IdChiave, IdProgetto, IdGruppoCoge, idgruppi, IdMastro, IDTipoConto) values (410, @p0, 'L01.8', 'L01.8', 10000002, 52, 'D.07', 4, 1)", "Trivelle")
         For Each riga In {New Object() {410, 52, 300, 0}, New Object() {110, 31, 0, 300}}
             Azienda.Sql(Ditta.Db, "insert into partitadoppia (NumeroTransazione, IdSede, DataTransazione, DataReport, IdConto, IdGruppo, IdProgetto, IdProgettoRendiconto, IdValuta, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi, Description, IdSedeCompetenza, IdSedeAmm) values (985, 1, @p0, @p0, @p1, @p2, 10000002, 10000002, 1001, @p3, @p4, @p3, @p4, @p5, 2, 2)", New Date(2024, 3, 4), riga(0), riga(1), riga(2), riga(3), "Trivella")
