@@ -115,6 +115,21 @@ Partial Friend Class ReportProgetti
         Me.Cursor = System.Windows.Forms.Cursors.Default
 	End Sub
 
+	''' <summary>
+	''' Indexes the columns by which the dettaglispese view of one project reads the ledger: its
+	''' account, report date, transaction number and sede, and the accounts' project. It builds no
+	''' view and changes no row (Command22 opens the same report without it); Add_Index rebuilds
+	''' an index that is already there.
+	''' </summary>
+	Private Sub creaindecModSpeseSingleProject()
+		On Error Resume Next
+		Add_Index(NomeContabilità, "IDConto")
+		Add_Index(NomeContabilità, "DataReport")
+		Add_Index(NomeContabilità, "NumeroTransazione")
+		Add_Index(NomeContabilità, "IdSede")
+		Add_Index("Conti", "IdProgetto")
+	End Sub
+
 
 	''' <summary>
 	''' Opens the project balance report directly, with no checks and no view rebuild.
