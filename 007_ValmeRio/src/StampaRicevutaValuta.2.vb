@@ -264,7 +264,6 @@ Partial Module StampaRicevutaValuta
         sql = sql & vbCrLf & " or"
         sql = sql & vbCrLf & " b.idconto = " & Id_contoChiusuraP()
         sql = sql & vbCrLf & " )))  "
-        sql = sql & vbCrLf & " )"
         ' Grouping is by account only. The date columns are constants and need no grouping.
         sql = sql & vbCrLf & " group by  "
         sql = sql & vbCrLf & "PartitadoppiaValuta.IDConto "
