@@ -390,6 +390,94 @@ Partial Friend Class ReportProgetti
 		Me.Cursor = System.Windows.Forms.Cursors.Default
 	End Sub
 	
+	''' <summary>
+	''' The non-local twin of Command1: PreparaStampaNonLoco leaves out the transactions that
+	''' PreparaStampaLoco holds, so that view is built first for the same period.
+	''' </summary>
+	Private Sub Command6_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command6.Click
+		If Not IsDate(DCInterim.Text) Then
+			DCInterim.Focus()
+			Exit Sub
+		End If
+		If IsNothing.IsNt(DataInizio) Or IsNothing.IsNt(DataFine) Or IsNothing.IsNt(Id_Progetto) Then
+			MsgBox(S_NonCompleto)
+			DataCombo3.Focus()
+			Exit Sub
+		End If
+		If DataInizio > DataFine Then
+			MsgBox(S_WrongDate)
+			DataCombo3.Focus()
+			Exit Sub
+		End If
+		Me.Cursor = System.Windows.Forms.Cursors.AppStarting
+		StampaSpesoLoco(StringaNome, CInt(Revisions.Text), N_Interim, ArrDate, DataFine, CDate(Datainiziotrans.Text), False)
+		StampaSpesoNonLoco(StringaNome, CInt(Revisions.Text), N_Interim, ArrDate, DataFine, CDate(Datainiziotrans.Text), False)
+		Close_rrcd()
+		RefreshLinks()
+		Me.Visible = True
+		AccessReport(Percorso_db, "MovimentiNonLoco", 2)
+		Me.Cursor = System.Windows.Forms.Cursors.Default
+	End Sub
+	
+	''' <summary>
+	''' The non-local expenses in total, with the currency pair of Command6's routines
+	''' (StampaValutaSpesoNonLoco reads the PreparaStampaLoco that StampaValutaSpesoLoco builds).
+	''' </summary>
+	Private Sub Command7_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command7.Click
+		If Not IsDate(DCInterim.Text) Then
+			DCInterim.Focus()
+			Exit Sub
+		End If
+		If IsNothing.IsNt(DataInizio) Or IsNothing.IsNt(DataFine) Or IsNothing.IsNt(Id_Progetto) Then
+			MsgBox(S_NonCompleto)
+			DataCombo3.Focus()
+			Exit Sub
+		End If
+		If DataInizio > DataFine Then
+			MsgBox(S_WrongDate)
+			DataCombo3.Focus()
+			Exit Sub
+		End If
+		Me.Cursor = System.Windows.Forms.Cursors.AppStarting
+		StampaValutaSpesoLoco(StringaNome, CInt(Revisions.Text), N_Interim, ArrDate, DataFine, CDate(Datainiziotrans.Text), False)
+		StampaValutaSpesoNonLoco(StringaNome, CInt(Revisions.Text), N_Interim, ArrDate, DataFine, CDate(Datainiziotrans.Text), False)
+		Close_rrcd()
+		RefreshLinks()
+		Me.Visible = True
+		AccessReport(Percorso_db, "TotaleMovimentiNonLoco", 2)
+		Me.Cursor = System.Windows.Forms.Cursors.Default
+	End Sub
+	
+	''' <summary>
+	''' The local expenses in total by budget line: StampaValutaSommaSpesoLoco builds
+	''' PreparaStampaSommaLoco from the currency ledger, with the budget of the first interims.
+	''' </summary>
+	Private Sub Command8_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command8.Click
+		If Not IsDate(DCInterim.Text) Then
+			DCInterim.Focus()
+			Exit Sub
+		End If
+		If IsNothing.IsNt(DataInizio) Or IsNothing.IsNt(DataFine) Or IsNothing.IsNt(Id_Progetto) Then
+			MsgBox(S_NonCompleto)
+			DataCombo3.Focus()
+			Exit Sub
+		End If
+		If DataInizio > DataFine Then
+			MsgBox(S_WrongDate)
+			DataCombo3.Focus()
+			Exit Sub
+		End If
+		Me.Cursor = System.Windows.Forms.Cursors.AppStarting
+		N_Interim = CInt(Colonne.Text)
+		If IsNothing.IsNt(StringaNome) Then Exit Sub
+		StampaValutaSommaSpesoLoco(StringaNome, CInt(Revisions.Text), N_Interim, ArrDate, DataFine, CDate(Datainiziotrans.Text))
+		Close_rrcd()
+		RefreshLinks()
+		Me.Visible = True
+		AccessReport(Percorso_db, "TotaleMovimentiLoco", 2)
+		Me.Cursor = System.Windows.Forms.Cursors.Default
+	End Sub
+	
 	Private Sub Command10_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command10.Click
 		Me.Cursor = System.Windows.Forms.Cursors.AppStarting
 		' Opens directly, with no check on the chosen project or period.

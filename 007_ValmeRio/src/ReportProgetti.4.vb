@@ -275,6 +275,137 @@ ErrHandler:
         MsgBox(Err.Description)
 		Resume Exit_Renamed
 	End Sub
+	''' <summary>
+	''' Budget and interim periods, as Command25 without MAE: StampaBudgetPeriodi, like the other
+	''' budget buttons' routines, reads the form's ledger (NomeContabilità) and picks the budget
+	''' columns of the chosen currency (Id_Valuta) itself; it builds PreparaStampaBudgetTmp and
+	''' AAARep, which the report reads.
+	''' </summary>
+	Private Sub Command4_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command4.Click
+		Dim Report As String
+		
+		On Error GoTo ErrHandler
+		
+		If Not IsDate(DCInterim.Text) Then
+			DCInterim.Focus()
+			Exit Sub
+		End If
+		
+		If IsNt(DataInizio) Or IsNt(DataFine) Or IsNt(Id_Progetto) Then
+            MsgBox(S_NonCompleto)
+			DataCombo3.Focus()
+			Exit Sub
+		End If
+		
+		If DataInizio > DataFine Then
+            MsgBox(S_WrongDate)
+			DataCombo3.Focus()
+			Exit Sub
+		End If
+		
+		Me.Cursor = System.Windows.Forms.Cursors.AppStarting
+		N_Interim = CInt(Colonne.Text)
+		If IsNt(StringaNome) Then Exit Sub
+		StampaBudgetPeriodi(StringaNome, CInt(Revisions.Text), N_Interim, ArrDate, DataFine)
+		Close_rrcd()
+		RefreshLinks()
+		If Exho Then
+			Report = "BudgetAndInterim"
+		Else
+			Report = "BudgetAndInterimNoE"
+		End If
+		Me.Visible = True
+		AccessReport(Percorso_db, Report, 2)
+Exit_Renamed: 
+		Me.Cursor = System.Windows.Forms.Cursors.Default
+		Exit Sub
+		
+ErrHandler: 
+        MsgBox(Err.Description)
+		Resume Exit_Renamed
+	End Sub
+	Private Sub Command4_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command4.Enter
+		' The report needs an interim date; without one the focus goes back to its box.
+		If Not IsDate(DCInterim.Text) Then DCInterim.Focus()
+	End Sub
+	''' <summary>
+	''' Budget and its revisions up to the number in Revisions: StampaBudgetRevision builds
+	''' PreparaStampaBudgetRevised, in the chosen currency (Id_Valuta) as Command4's routine.
+	''' </summary>
+	Private Sub Command5_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command5.Click
+		Dim Report As String
+		
+		If Not IsDate(DCInterim.Text) Then
+			DCInterim.Focus()
+			Exit Sub
+		End If
+		
+		If IsNt(DataInizio) Or IsNt(DataFine) Or IsNt(Id_Progetto) Then
+            MsgBox(S_NonCompleto)
+			DataCombo3.Focus()
+			Exit Sub
+		End If
+		
+		If DataInizio > DataFine Then
+            MsgBox(S_WrongDate)
+			DataCombo3.Focus()
+			Exit Sub
+		End If
+		
+		Me.Cursor = System.Windows.Forms.Cursors.AppStarting
+		If IsNt(StringaNome) Then Exit Sub
+		StampaBudgetRevision(StringaNome, CInt(Revisions.Text), N_Interim, ArrDate, DataFine)
+		Close_rrcd()
+		RefreshLinks()
+		If Exho Then
+			Report = "BudgetAndRevision"
+		Else
+			Report = "BudgetAndRevisionNoE"
+		End If
+		Me.Visible = True
+		AccessReport(Percorso_db, Report, 2)
+		Me.Cursor = System.Windows.Forms.Cursors.Default
+	End Sub
+	''' <summary>
+	''' The form's currency button: StampaValutaBudgetSpese is the currency twin of Command3's
+	''' StampaBudgetSpese, from the currency ledger PartitaDoppiaValuta; it builds
+	''' PreparaStampaSpeseTmp and PreparaStampaSpese, which the report reads.
+	''' </summary>
+	Private Sub Command37_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command37.Click
+		Dim Report As String
+		
+		If Not IsDate(DCInterim.Text) Then
+			DCInterim.Focus()
+			Exit Sub
+		End If
+		
+		If IsNt(DataInizio) Or IsNt(DataFine) Or IsNt(Id_Progetto) Then
+            MsgBox(S_NonCompleto)
+			DataCombo3.Focus()
+			Exit Sub
+		End If
+		
+		If DataInizio > DataFine Then
+            MsgBox(S_WrongDate)
+			DataCombo3.Focus()
+			Exit Sub
+		End If
+		
+		Me.Cursor = System.Windows.Forms.Cursors.AppStarting
+		N_Interim = CInt(Colonne.Text)
+		If IsNt(StringaNome) Then Exit Sub
+		StampaValutaBudgetSpese(StringaNome, CInt(Revisions.Text), N_Interim, ArrDate, DataFine)
+		Close_rrcd()
+		RefreshLinks()
+		If Exho Then
+			Report = "TotalExpensesCurr"
+		Else
+			Report = "TotalExpensesCurrNoE"
+		End If
+		Me.Visible = True
+		AccessReport(Percorso_db, Report, 2)
+		Me.Cursor = System.Windows.Forms.Cursors.Default
+	End Sub
 	Private Sub Command3_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command3.Click
 		Dim Report As String
 		
