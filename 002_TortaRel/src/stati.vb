@@ -353,7 +353,7 @@ Friend Class stati
                 If rrcd1.EOF Then
                     rrcd1.AddNew()
                     rrcd1.Fields("id").Value = F_MaxIdValuta() + 1
-                    rrcd1.Fields("descrizione").Value = Trim(rrcd10.Fields("IsoValuta").Value)
+                    rrcd1.Fields("descrizione").Value = Trim(IsoValuta.Text)
                     rrcd1.Fields("idsede").Value = 1
                     rrcd1.Update()
                 End If
@@ -368,8 +368,8 @@ Friend Class stati
                     rrcd1.AddNew()
                 End If
 
-                rrcd1.Fields("id").Value = F_Valuta(Trim(rrcd10.Fields("IsoValuta").Value))
-                rrcd1.Fields("descrizione").Value = Trim(rrcd10.Fields("IsoValuta").Value)
+                rrcd1.Fields("id").Value = F_Valuta(Trim(IsoValuta.Text))
+                rrcd1.Fields("descrizione").Value = Trim(IsoValuta.Text)
                 rrcd1.Fields("idsede").Value = rrcd2.Fields("idsede").Value
 
 

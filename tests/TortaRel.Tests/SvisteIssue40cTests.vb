@@ -1,0 +1,32 @@
+Imports Xunit
+
+''' <summary>
+''' Slips of issue 40 in 002's admin forms, through the forms' own code on a company with the
+''' tables of 007's schema builder: a state's currency (stati).
+''' </summary>
+<Collection("Programma")>
+Public Class SvisteIssue40cTests
+    Private Shared ReadOnly Ditta As String = NuovaAzienda("AziendaCompleta.sql")
+
+    ''' <summary>stati: a state's currency, edited, reaches its office's currencies (valuteloco).</summary>
+    <Fact>
+    Public Sub LaValutaDiUnoStatoArrivaAlleSueSedi()
+        Sql(Ditta, "INSERT INTO valute (Id, Descrizione, IdSede) VALUES (1, 'USD', 1)")
+        Sql(Ditta, "INSERT INTO stati (DescStato) VALUES ('Italia'); INSERT INTO stati (DescStato) VALUES ('Kenya')")
+        Sql(Ditta, "INSERT INTO elencosedi (Città, IdStato) SELECT 'Nairobi', IdStato FROM stati WHERE DescStato = 'Kenya'")
+        Dim f As New stati
+        Dim messaggi = ModaliChiuse(Sub()
+                                        f.Show()
+                                        f.DataGrid1.CurrentCell = f.DataGrid1.Rows.Cast(Of DataGridViewRow).Single(Function(g) CStr(g.Cells("DescStato").Value) = "Kenya").Cells("DescStato")
+                                        Evento(f.DataGrid1, "OnDoubleClick", EventArgs.Empty)
+                                        f.IsoValuta.Text = "KES"
+                                        Tasto(f.IsoValuta, ChrW(13))
+                                    End Sub)
+        ChiudiForm()
+        Assert.Empty(messaggi)
+        Dim r = Sql(Ditta, "SELECT l.Id, l.Descrizione FROM valuteloco l JOIN elencosedi s ON s.IdSede = l.IdSede WHERE s.Città = 'Nairobi'")
+        Assert.Equal(1, r.Rows.Count)
+        Assert.Equal("KES", r.Rows(0)("Descrizione"))
+        Assert.Equal(2, CInt(r.Rows(0)("Id")))
+    End Sub
+End Class
