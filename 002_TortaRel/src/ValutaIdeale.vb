@@ -25,7 +25,7 @@ Module ValutaIdeale
         RisF_MaxIdValuta = 1001
         With rs
             .Open("select max(id) as id from valute where idsede = 1", cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
-            If Not .EOF Then RisF_MaxIdValuta = .Fields!id.Value
+            If Not .EOF Then RisF_MaxIdValuta = Val(.Fields!id.Value & "")
             .Close()
         End With
 

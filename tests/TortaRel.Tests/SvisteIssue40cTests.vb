@@ -8,10 +8,10 @@ Imports Xunit
 Public Class SvisteIssue40cTests
     Private Shared ReadOnly Ditta As String = NuovaAzienda("AziendaCompleta.sql")
 
-    ''' <summary>stati: a state's currency, edited, reaches its office's currencies (valuteloco).</summary>
+    ''' <summary>stati: a state's currency, edited on a company with no currency yet, is its first
+    ''' currency (valute, id 1) and reaches its office's currencies (valuteloco).</summary>
     <Fact>
     Public Sub LaValutaDiUnoStatoArrivaAlleSueSedi()
-        Sql(Ditta, "INSERT INTO valute (Id, Descrizione, IdSede) VALUES (1, 'USD', 1)")
         Sql(Ditta, "INSERT INTO stati (DescStato) VALUES ('Italia'); INSERT INTO stati (DescStato) VALUES ('Kenya')")
         Sql(Ditta, "INSERT INTO elencosedi (Città, IdStato) SELECT 'Nairobi', IdStato FROM stati WHERE DescStato = 'Kenya'")
         Dim f As New stati
@@ -24,9 +24,10 @@ Public Class SvisteIssue40cTests
                                     End Sub)
         ChiudiForm()
         Assert.Empty(messaggi)
+        Assert.Equal(1, CInt(Sql(Ditta, "SELECT Id FROM valute WHERE Descrizione = 'KES'").Rows(0)(0)))
         Dim r = Sql(Ditta, "SELECT l.Id, l.Descrizione FROM valuteloco l JOIN elencosedi s ON s.IdSede = l.IdSede WHERE s.Città = 'Nairobi'")
         Assert.Equal(1, r.Rows.Count)
         Assert.Equal("KES", r.Rows(0)("Descrizione"))
-        Assert.Equal(2, CInt(r.Rows(0)("Id")))
+        Assert.Equal(1, CInt(r.Rows(0)("Id")))
     End Sub
 End Class
