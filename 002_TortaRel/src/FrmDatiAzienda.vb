@@ -228,7 +228,7 @@ Partial Friend Class FrmDatiAzienda
             If IsNt(C_incasso) = False Then
                 ' Reloads the name of the committed id, so text typed without a list selection is
                 ' replaced on re-entry.
-                DCPagamento1.Text = CaricaValore("CondizioniPagamento", "AttivitaIG", "IDPagamento", C_incasso)
+                DCPagamento1.Text = CaricaValore("CondizioniPagamento", "Descrizione", "IDPagamento", C_incasso)
             End If
 			DCPagamento1.Select(0, Len(DCPagamento1.Text))
 
@@ -260,7 +260,7 @@ Partial Friend Class FrmDatiAzienda
     Private Sub DCPagamento2_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DCPagamento2.Enter
 
         If IsNt(C_Pagamento) = False Then
-            DCPagamento2.Text = CaricaValore("CondizioniPagamento", "AttivitaIG", "IDPagamento", C_Pagamento)
+            DCPagamento2.Text = CaricaValore("CondizioniPagamento", "Descrizione", "IDPagamento", C_Pagamento)
         End If
         DCPagamento2.Select(0, Len(DCPagamento2.Text))
 
@@ -385,8 +385,8 @@ Partial Friend Class FrmDatiAzienda
 		' A failing list load is skipped without a message, leaving that combo empty.
 		On Error Resume Next
         ' Both payment lists come from the same table and query.
-        CaricaCB(DCPagamento2, "SELECT IDPagamento, AttivitaIG FROM  CondizioniPagamento  order by AttivitaIG", "AttivitaIG", "IDPagamento")
-        CaricaCB(DCPagamento1, "SELECT IDPagamento, AttivitaIG FROM  CondizioniPagamento  order by AttivitaIG", "AttivitaIG", "IDPagamento")
+        CaricaCB(DCPagamento2, "SELECT IDPagamento, Descrizione FROM  CondizioniPagamento  order by Descrizione", "Descrizione", "IDPagamento")
+        CaricaCB(DCPagamento1, "SELECT IDPagamento, Descrizione FROM  CondizioniPagamento  order by Descrizione", "Descrizione", "IDPagamento")
         CaricaCB(DcFisco, "SELECT Code, Nome FROM  FE_RegimeFiscale  order by Code", "Nome", "Code")
 
         On Error Resume Next
@@ -576,12 +576,12 @@ Partial Friend Class FrmDatiAzienda
             ' The stored id is kept, so a save that never touches the list writes the same id
             ' back.
             C_Pagamento = rwvs.Fields("IDPagamento").Value
-            DCPagamento2.Text = CaricaValore("CondizioniPagamento", "AttivitaIG", "IDPagamento", C_Pagamento)
+            DCPagamento2.Text = CaricaValore("CondizioniPagamento", "Descrizione", "IDPagamento", C_Pagamento)
 		End If
 
 		If IsNt(rwvs.Fields("IdIncasso").Value) = False Then
             C_incasso = rwvs.Fields("IdIncasso").Value
-            DCPagamento1.Text = CaricaValore("CondizioniPagamento", "AttivitaIG", "IDPagamento", C_incasso)
+            DCPagamento1.Text = CaricaValore("CondizioniPagamento", "Descrizione", "IDPagamento", C_incasso)
 		End If
 
         If IsNt(rwvs.Fields("nome").Value) = False Then Nomesocietà.Text = rwvs.Fields("nome").Value
@@ -603,7 +603,7 @@ Partial Friend Class FrmDatiAzienda
         End If
 
         If IsNt(C_incasso) = False Then
-            DCPagamento1.Text = CaricaValore("CondizioniPagamento", "AttivitaIG", "IDPagamento", C_incasso)
+            DCPagamento1.Text = CaricaValore("CondizioniPagamento", "Descrizione", "IDPagamento", C_incasso)
         End If
 
         If IsNt(rwvs.Fields("Codicefiscale").Value) = False Then Codice_fiscale.Text = rwvs.Fields("Codicefiscale").Value

@@ -2,7 +2,8 @@ Imports Xunit
 
 ''' <summary>
 ''' Slips of issue 40 in 002's admin forms, through the forms' own code on a company with the
-''' tables of 007's schema builder: a state's currency (stati).
+''' tables of 007's schema builder: a state's currency (stati) and the company's payment terms
+''' (FrmDatiAzienda).
 ''' </summary>
 <Collection("Programma")>
 Public Class SvisteIssue40cTests
@@ -29,5 +30,21 @@ Public Class SvisteIssue40cTests
         Assert.Equal(1, r.Rows.Count)
         Assert.Equal("KES", r.Rows(0)("Descrizione"))
         Assert.Equal(1, CInt(r.Rows(0)("Id")))
+    End Sub
+
+    ''' <summary>FrmDatiAzienda: the company's payment and collection terms show by name, picked
+    ''' from the lists of the payment terms.</summary>
+    <Fact>
+    Public Sub IDatiAziendaMostranoLeCondizioniDiPagamento()
+        Sql(Ditta, "INSERT INTO CondizioniPagamento (Descrizione) VALUES ('Bonifico a 30'); INSERT INTO CondizioniPagamento (Descrizione) VALUES ('Rimessa diretta')")
+        Sql(Ditta, "INSERT INTO DatiAzienda (Nome, IdPagamento, IdIncasso) VALUES ('Azienda', 1, 2)")
+        Dim f As New FrmDatiAzienda
+        Dim messaggi = ModaliChiuse(Sub() f.Show())
+        Dim voci = {f.DCPagamento2.Items.Count, f.DCPagamento1.Items.Count}
+        Dim testi = {f.DCPagamento2.Text, f.DCPagamento1.Text}
+        ChiudiForm()
+        Assert.Empty(messaggi)
+        Assert.Equal({2, 2}, voci)
+        Assert.Equal({"Bonifico a 30", "Rimessa diretta"}, testi)
     End Sub
 End Class
