@@ -365,8 +365,8 @@ Partial Module ImportaInHq1
             End If
             ' The lock date only ever moves forward. A NULL source date leaves the target as it
             ' is, and a target NULL takes the source date.
-            If Not IsDBNull(rrcd0!DateReportLocked) Then
-                If Not IsDBNull(rrcd1!DateReportLocked) Then
+            If Not IsDBNull(rrcd0!DateReportLocked.Value) Then
+                If Not IsDBNull(rrcd1!DateReportLocked.Value) Then
                     If CDate(rrcd1!DateReportLocked) < CDate(rrcd0!DateReportLocked) Then
                         rrcd1!DateReportLocked = rrcd0!DateReportLocked
                     End If

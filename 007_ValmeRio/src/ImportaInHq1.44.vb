@@ -349,8 +349,8 @@ Partial Module ImportaInHq1
 
                 ' The lock date only moves forward. The destination keeps the later of the two
                 ' dates, and a NULL on the source side never clears a destination date.
-                If Not IsDBNull(rrcd0!DateReportLocked) Then
-                    If Not IsDBNull(rrcd1!DateReportLocked) Then
+                If Not IsDBNull(rrcd0!DateReportLocked.Value) Then
+                    If Not IsDBNull(rrcd1!DateReportLocked.Value) Then
 
                         If CDate(rrcd1!DateReportLocked) < CDate(rrcd0!DateReportLocked) Then
                             rrcd1!DateReportLocked = rrcd0!DateReportLocked
