@@ -3,7 +3,8 @@ Imports Xunit
 
 ''' <summary>
 ''' Slips of issue 40 in 005's jobs: the import of a branch's projects (ImportaParziale, opened as
-''' the import menu opens it once the branch's backup is restored as CogeDatiSynchro + computer).
+''' the import menu opens it once the branch's backup is restored as CogeDatiSynchro + computer) and
+''' the journal correction (Correzione_contabilità).
 ''' </summary>
 Public Class SvisteIssue40cTests
     Implements IClassFixture(Of Azienda), IDisposable
@@ -38,5 +39,33 @@ Public Class SvisteIssue40cTests
         Dim messaggi = Azienda.ModaliChiuse(Sub() Azienda.Controllo(Of Button)(Azienda.Maschera("ImportaParziale"), "Command10").PerformClick(), DialogResult.Yes)
         Assert.DoesNotContain("Conversion from type 'Field' to type 'Date' is not valid.", messaggi)
         Assert.Equal(New Date(2023, 12, 31), CDate(Azienda.Sql(Ditta.Db, "select DateReportLocked from progetti where ID = 20000001").Rows(0)(0)))
+    End Sub
+
+    ''' <summary>Correzione contabilità (Avvio_contabilita's Command8): a transaction picked in the
+    ''' list and corrected (Command1) opens in M_Partitadoppia_errori, not the company chooser.</summary>
+    <Fact>
+    Public Sub UnaRegistrazioneDaCorreggereSiApre()
+        Azienda.Sql(Ditta.Db, "insert into elencosedi (Città) values (@p0)", "Roma")
+        Azienda.Sql(Ditta.Db, "insert into progetti (ID, TitoloBreve, IdSede, Chiuso, IdValutaReport) values (10000001, @p0, 1, 0, 1001)", "ONG")
+        For Each conto In {100, 110}
+            Azienda.Sql(Ditta.Db, "insert into conti (IdConto, NomeConto, IdProgetto, IdMastro) values (@p0, @p1, 10000001, 3)", conto, "Banca " & conto)
+            Azienda.Sql(Ditta.Db, "insert into partitadoppia (NumeroTransazione, IdSede, DataTransazione, DataReport, IdConto, IdProgetto, IdProgettoRendiconto, IdValuta, EuroDepositi, EuroPrelievi, Description, IdSedeCompetenza, IdSedeAmm) values (700, 1, @p0, @p0, @p1, 10000001, 10000001, 1001, 50, 0, @p2, 1, 1)", New Date(2024, 3, 20), conto, "Giro banche")
+        Next
+        Azienda.Campo("AbilitazioneUtente", "AB_Inserisci") = True
+        Azienda.Campo("AbilitazioneUtente", "AB_Progetta") = True
+        Azienda.ModaliChiuse(Sub() Azienda.Chiama("TreatForms", "LoadForm", "Avvio_contabilita", True))
+        Azienda.ModaliChiuse(Sub() Azienda.Controllo(Of Button)(Azienda.Maschera("Avvio_contabilita"), "Command8").PerformClick())
+        Dim f = Azienda.Maschera("Correzione_contabilità")
+        Azienda.Controllo(Of TextBox)(f, "Text1").Text = "700"
+        Dim sede = Azienda.Controllo(Of ComboBox)(f, "DataCombo1")
+        sede.SelectedValue = 1
+        Azienda.Evento(sede, "OnSelectionChangeCommitted", EventArgs.Empty)
+        Dim g = Azienda.Controllo(Of DataGridView)(f, "DataGrid1")
+        g.CurrentCell = g.Rows(0).Cells(0)
+        Azienda.Evento(g, "OnDoubleClick", EventArgs.Empty)
+        Dim messaggi = Azienda.ModaliChiuse(Sub() Azienda.Controllo(Of Button)(f, "Command1").PerformClick())
+        Assert.Empty(messaggi)
+        Assert.True(Azienda.Visibile("M_Partitadoppia_errori"))
+        Assert.False(Azienda.Visibile("Avvio_Azienda"))
     End Sub
 End Class
