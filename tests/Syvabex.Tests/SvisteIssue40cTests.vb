@@ -29,7 +29,7 @@ Public Class SvisteIssue40cTests
         Azienda.Sql(Ditta.Db, "insert into progetti (ID, TitoloBreve, IdSede, idSedeLocale, Chiuso, IdValutaReport, DateReportLocked) values (20000001, @p0, 2, 2, 0, 1001, @p1)", "Pozzi", New Date(2023, 12, 31))
         Dim synchro = "CogeDatiSynchro" & CStr(Azienda.Campo("ApriDbSede", "NomePc"))
         Azienda.Sql("master", "BACKUP DATABASE [" & Ditta.Db & "] TO DISK = 'C:\coge\Backup\Loco.bak'")
-        Azienda.Sql("master", "RESTORE DATABASE [" & synchro & "] FROM DISK = 'C:\coge\Backup\Loco.bak'")
+        Azienda.Sql("master", "RESTORE DATABASE [" & synchro & "] FROM DISK = 'C:\coge\Backup\Loco.bak' WITH REPLACE")
         Azienda.Sql(synchro, "update progetti set DateReportLocked = NULL")
         ' What Avvio_importa's Command9 reads from the restored database before it opens ImportaParziale.
         Azienda.Campo("Variabili", "IdSource") = 2
