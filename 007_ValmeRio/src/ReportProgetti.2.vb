@@ -470,6 +470,7 @@ Partial Friend Class ReportProgetti
 		Me.Cursor = System.Windows.Forms.Cursors.AppStarting
 		N_Interim = CInt(Colonne.Text)
 		If IsNothing.IsNt(StringaNome) Then Exit Sub
+		CaricaPartitadoppiaValuta()
 		StampaValutaSommaSpesoLoco(StringaNome, CInt(Revisions.Text), N_Interim, ArrDate, DataFine, CDate(Datainiziotrans.Text))
 		Close_rrcd()
 		RefreshLinks()

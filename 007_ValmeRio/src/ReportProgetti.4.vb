@@ -394,6 +394,7 @@ ErrHandler:
 		Me.Cursor = System.Windows.Forms.Cursors.AppStarting
 		N_Interim = CInt(Colonne.Text)
 		If IsNt(StringaNome) Then Exit Sub
+		CaricaPartitadoppiaValuta()
 		StampaValutaBudgetSpese(StringaNome, CInt(Revisions.Text), N_Interim, ArrDate, DataFine)
 		Close_rrcd()
 		RefreshLinks()
