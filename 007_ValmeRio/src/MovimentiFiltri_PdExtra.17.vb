@@ -508,7 +508,7 @@ acapo:
             sql = sql & vbCrLf & " case when NomeSocietà + ' ' + C.Badge is null THEN NomeSocietà else NomeSocietà  + ' ' + C.Badge end As nomesocietà "
             sql = sql & vbCrLf & " From contatti C "
             If Not IsNt(C_tipo) Then
-                sql = sql & vbCrLf & " and IdTipoAnagrafica =  " & C_tipo
+                sql = sql & vbCrLf & " where IdTipoAnagrafica =  " & C_tipo
             End If
             sql = sql & vbCrLf & " ORDER BY NomeSocietà "
             Call CaricaCB1(DataContatti, sql, "nomesocietà", "IdContatto")
