@@ -413,7 +413,7 @@ errore:
 		Sede_Passaggio = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("idsede").Value
 		' The row's transaction number and site, plus the ledger name, are left in globals before
 		' Sm_Conti loads.
-		NomeContabilità = "PartitaDoppia"
+		NomeContabilità = "PartitaDoppiaExtra"
 		
 		
 		On Error Resume Next
