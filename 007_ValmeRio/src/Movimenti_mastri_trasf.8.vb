@@ -387,15 +387,15 @@ Partial Class Movimenti_mastri_trasf
         Rig += 2
 
         Col = 5
-        ApriDbSede.Stringa = "=sum(" & Lettera(Col) & "10" & ":" & Lettera(Col) & Rig - 2 & ")"
+        ApriDbSede.Stringa = "=sum(" & Lettera(Col) & "8" & ":" & Lettera(Col) & Rig - 2 & ")"
         MyXl.Application.Cells(Rig, Col).Value = ApriDbSede.Stringa
 
         Col = 6
-        ApriDbSede.Stringa = "=sum(" & Lettera(Col) & "10" & ":" & Lettera(Col) & Rig - 2 & ")"
+        ApriDbSede.Stringa = "=sum(" & Lettera(Col) & "8" & ":" & Lettera(Col) & Rig - 2 & ")"
         MyXl.Application.Cells(Rig, Col).Value = ApriDbSede.Stringa
 
         Col = 7
-        ApriDbSede.Stringa = "=sum(" & Lettera(Col) & "10" & ":" & Lettera(Col) & Rig - 2 & ")"
+        ApriDbSede.Stringa = "=sum(" & Lettera(Col) & "8" & ":" & Lettera(Col) & Rig - 2 & ")"
         MyXl.Application.Cells(Rig, Col).Value = ApriDbSede.Stringa
 
         ' Each group gets the same three sum formulas as the fixed amount columns, using the same
@@ -407,13 +407,13 @@ Partial Class Movimenti_mastri_trasf
 
             MyXl.Application.Cells(Rig, Col).Select()
 
-            ApriDbSede.Stringa = "=sum(" & Lettera(Col) & "10" & ":" & Lettera(Col) & Rig - 2 & ")"
+            ApriDbSede.Stringa = "=sum(" & Lettera(Col) & "8" & ":" & Lettera(Col) & Rig - 2 & ")"
             MyXl.Application.Cells(Rig, Col).Value = ApriDbSede.Stringa
 
-            ApriDbSede.Stringa = "=sum(" & Lettera(Col + 1) & "10" & ":" & Lettera(Col + 1) & Rig - 2 & ")"
+            ApriDbSede.Stringa = "=sum(" & Lettera(Col + 1) & "8" & ":" & Lettera(Col + 1) & Rig - 2 & ")"
             MyXl.Application.Cells(Rig, Col + 1).Value = ApriDbSede.Stringa
 
-            ApriDbSede.Stringa = "=sum(" & Lettera(Col + 2) & "10" & ":" & Lettera(Col + 2) & Rig - 2 & ")"
+            ApriDbSede.Stringa = "=sum(" & Lettera(Col + 2) & "8" & ":" & Lettera(Col + 2) & Rig - 2 & ")"
             MyXl.Application.Cells(Rig, Col + 2).Value = ApriDbSede.Stringa
 
         Next i
