@@ -20,16 +20,16 @@ Partial Class Movimenti_Ripartizione2
 
 
         sql = "SELECT"
-        sql = sql & vbCrLf & " SUM(partitadoppia.ImportoDepositi) AS Dare,"
-        sql = sql & vbCrLf & " SUM(partitadoppia.ImportoPrelievi) AS Avere,"
-        sql = sql & vbCrLf & " SUM(partitadoppia.EuroDepositi) AS DareEuro,"
-        sql = sql & vbCrLf & " SUM(partitadoppia.EuroPrelievi) AS AvereEuro,"
+        sql = sql & vbCrLf & " SUM(partitadoppia.ImportoDepositi) AS ImportoDepositi,"
+        sql = sql & vbCrLf & " SUM(partitadoppia.ImportoPrelievi) AS ImportoPrelievi,"
+        sql = sql & vbCrLf & " SUM(partitadoppia.EuroDepositi) AS EuroDepositi,"
+        sql = sql & vbCrLf & " SUM(partitadoppia.EuroPrelievi) AS EuroPrelievi"
 
         sql = sql & vbCrLf & " FROM "
         sql = sql & vbCrLf & " PartitaDoppiaRipartizioni"
         sql = sql & vbCrLf & " INNER JOIN partitadoppia ON PartitaDoppiaRipartizioni.NumeroTransazione = partitadoppia.NumeroTransazione and "
 
-        sql = sql & vbCrLf & " PartitaDoppiaRipartizioni.idsede = partitadoppia.idsede"
+        sql = sql & vbCrLf & " PartitaDoppiaRipartizioni.idsede = partitadoppia.idsede INNER JOIN conti ON conti.Idconto = partitadoppia.Idconto"
 
         sql = sql & vbCrLf & " Where "
 
@@ -161,18 +161,16 @@ Partial Class Movimenti_Ripartizione2
 
 
         sql = "SELECT"
-        sql = sql & vbCrLf & " SUM(partitadoppia.ImportoDepositi) AS Dare,"
-        sql = sql & vbCrLf & " SUM(partitadoppia.ImportoPrelievi) AS Avere,"
-        sql = sql & vbCrLf & " SUM(partitadoppia.EuroDepositi) AS DareEuro,"
-        sql = sql & vbCrLf & " SUM(partitadoppia.EuroPrelievi) AS AvereEuro,"
+        sql = sql & vbCrLf & " SUM(partitadoppia.ImportoDepositi) AS ImportoDepositi,"
+        sql = sql & vbCrLf & " SUM(partitadoppia.ImportoPrelievi) AS ImportoPrelievi,"
+        sql = sql & vbCrLf & " SUM(partitadoppia.EuroDepositi) AS EuroDepositi,"
+        sql = sql & vbCrLf & " SUM(partitadoppia.EuroPrelievi) AS EuroPrelievi"
 
         sql = sql & vbCrLf & " FROM "
         sql = sql & vbCrLf & " PartitaDoppiaRipartizioni"
         sql = sql & vbCrLf & " INNER JOIN partitadoppia ON PartitaDoppiaRipartizioni.NumeroTransazione = partitadoppia.NumeroTransazione and "
 
-        sql = sql & vbCrLf & " PartitaDoppiaRipartizioni.idsede = partitadoppia.idsede"
-
-        sql = sql & vbCrLf & " Where "
+        sql = sql & vbCrLf & " PartitaDoppiaRipartizioni.idsede = partitadoppia.idsede INNER JOIN conti ON conti.Idconto = partitadoppia.Idconto"
 
         sql = sql & vbCrLf & " Where "
 
