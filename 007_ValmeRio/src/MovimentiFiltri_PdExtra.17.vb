@@ -413,7 +413,7 @@ errore:
 		Sede_Passaggio = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("idsede").Value
 		' The row's transaction number and site, plus the ledger name, are left in globals before
 		' Sm_Conti loads.
-		NomeContabilità = "PartitaDoppia"
+		NomeContabilità = "PartitaDoppiaExtra"
 		
 		
 		On Error Resume Next
@@ -508,7 +508,7 @@ acapo:
             sql = sql & vbCrLf & " case when NomeSocietà + ' ' + C.Badge is null THEN NomeSocietà else NomeSocietà  + ' ' + C.Badge end As nomesocietà "
             sql = sql & vbCrLf & " From contatti C "
             If Not IsNt(C_tipo) Then
-                sql = sql & vbCrLf & " and IdTipoAnagrafica =  " & C_tipo
+                sql = sql & vbCrLf & " where IdTipoAnagrafica =  " & C_tipo
             End If
             sql = sql & vbCrLf & " ORDER BY NomeSocietà "
             Call CaricaCB1(DataContatti, sql, "nomesocietà", "IdContatto")
