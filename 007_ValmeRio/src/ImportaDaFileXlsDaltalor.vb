@@ -855,6 +855,7 @@ ERR:
         Do
             If C_rig = DataGrid2.Rows.Count Then Exit Do
             DataGrid2.Rows(C_rig).Selected = True
+            DataGrid2.CurrentCell = DataGrid2.Rows(C_rig).Cells(1)
 
             NrRegistrazioni = NrRegistrazioni + 1
             If IsNt(DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("Expenses").Value) Then
@@ -899,6 +900,7 @@ PROSSIMO:
         Do
             If C_rig = DataGrid2.Rows.Count Then Exit Do
             DataGrid2.Rows(C_rig).Selected = True
+            DataGrid2.CurrentCell = DataGrid2.Rows(C_rig).Cells(1)
 
             ' Skip rules, in order: empty Cash; Expenses and EuroExpenses both empty; Expenses
             ' non-numeric or zero; empty BudgetItem; Cash not matching Combo2; BudgetItem
@@ -1344,6 +1346,7 @@ errore:
         Do
             If C_rig = DataGrid2.Rows.Count Then Exit Do
             DataGrid2.Rows(C_rig).Selected = True
+            DataGrid2.CurrentCell = DataGrid2.Rows(C_rig).Cells(1)
 
             On Error Resume Next
             Mystring = DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("BudgetItem").Value
