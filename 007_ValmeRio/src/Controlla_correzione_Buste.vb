@@ -1425,7 +1425,7 @@ ControlErr:
         sql = sql + vbCrLf + " [definito] int NULL,"                                                          'uso libero
         sql = sql + vbCrLf + " [IdImpegnoDettaglio] int NULL, "                                               'id della riga di budget
         sql = sql + vbCrLf + " [IdSedeAmm] int NULL, "                                                        'id della sede di amministrazione
-        sql = sql + vbCrLf + " [idpagamento] int not null default 1, "                                        'id del tipo di pagamento
+        sql = sql + vbCrLf + " [idpagamento] int null default 1, "                                        'id del tipo di pagamento
         sql = sql + vbCrLf + " [IdAttivita] int NULL, "                                                       'id attivita
         sql = sql + vbCrLf + " [NumeroTransazioneOrigine] int NULL, "                                         'numero transazione origine (ad es. dove e' stato fatturato il cespite)
         sql = sql + vbCrLf + " [IdSedeorigine] int NULL, "                                                    'id sede origine(ad es. dove e' stato fatturato il cespite)
@@ -1840,7 +1840,7 @@ ControlErr:
         sql = sql + vbCrLf + " [definito] int NULL,"                                                          'uso libero
         sql = sql + vbCrLf + " [IdImpegnoDettaglio] int NULL, "                                               'id della riga di budget
         sql = sql + vbCrLf + " [IdSedeAmm] int NULL, "                                                        'id della sede di amministrazione
-        sql = sql + vbCrLf + " [idpagamento] int not null default 1, "                                        'id del tipo di pagamento
+        sql = sql + vbCrLf + " [idpagamento] int null default 1, "                                        'id del tipo di pagamento
         sql = sql + vbCrLf + " [IdAttivita] int NULL, "                                                       'id attivita
         sql = sql + vbCrLf + " [NumeroTransazioneOrigine] int NULL, "                                         'numero transazione origine (ad es. dove e' stato fatturato il cespite)
         sql = sql + vbCrLf + " [IdSedeorigine] int NULL, "                                                    'id sede origine(ad es. dove e' stato fatturato il cespite)
@@ -1901,7 +1901,7 @@ ControlErr:
         sql = sql + vbCrLf + " [definito] int NULL,"                                                          'uso libero
         sql = sql + vbCrLf + " [IdImpegnoDettaglio] int NULL, "                                               'id della riga di budget
         sql = sql + vbCrLf + " [IdSedeAmm] int NULL, "                                                        'id della sede di amministrazione
-        sql = sql + vbCrLf + " [idpagamento] int not null default 1, "                                        'id del tipo di pagamento
+        sql = sql + vbCrLf + " [idpagamento] int null default 1, "                                        'id del tipo di pagamento
         sql = sql + vbCrLf + " [IdAttivita] int NULL, "                                                       'id attivita
         sql = sql + vbCrLf + " [NumeroTransazioneOrigine] int NULL, "                                         'numero transazione origine (ad es. dove e' stato fatturato il cespite)
         sql = sql + vbCrLf + " [IdSedeorigine] int NULL, "                                                    'id sede origine(ad es. dove e' stato fatturato il cespite)

@@ -316,9 +316,7 @@ L0:
         sql = sql + vbCrLf + " [definito] int NULL,"
         sql = sql + vbCrLf + " [IdImpegnoDettaglio] int NULL, "
         sql = sql + vbCrLf + " [IdSedeAmm] int NULL, "
-        ' A NOT NULL default applies only when the column is omitted. The INSERT below names
-        ' idPagamento, so an explicit NULL from the old table is rejected.
-        sql = sql + vbCrLf + " [idpagamento] int not null default 1, "
+        sql = sql + vbCrLf + " [idpagamento] int null default 1, "
         sql = sql + vbCrLf + " [IdAttivita] int NULL, "
         sql = sql + vbCrLf + " [NumeroTransazioneOrigine] int NULL, "
         sql = sql + vbCrLf + " [IdSedeorigine] int NULL, "

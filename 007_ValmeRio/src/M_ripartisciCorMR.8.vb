@@ -75,7 +75,7 @@ Partial Friend Class M_RipartisciCorMR
         sql = sql & vbCrLf & " [definito] int NULL,"
         sql = sql & vbCrLf & " [IdImpegnoDettaglio] int NULL, " 'CampoPresenteInPartitaDoppia
         sql = sql & vbCrLf & " [IdSedeAmm] int NULL, "
-        sql = sql & vbCrLf & " [idpagamento] int not null default 1, "
+        sql = sql & vbCrLf & " [idpagamento] int null default 1, "
 
 
         sql = sql & vbCrLf & " [NumeroTransazioneOrigine] int NULL, "
