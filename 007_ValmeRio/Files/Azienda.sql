@@ -4349,7 +4349,7 @@ CREATE TABLE  partitadoppiaExtra(
  ,QuotaDeduzione float   NULL
  ,IdSedeCompetenza int NULL
  ,IdSedeAmm int NULL
- ,idpagamento int NOT NULL  DEFAULT ((1))
+ ,idpagamento int NULL  DEFAULT ((1))
  ,IdPrevidenza int NULL
  ,IdImpegnoDettaglio int NULL
  ,Seleziona bit NOT NULL  DEFAULT (0)

@@ -482,9 +482,7 @@ Partial Module CreaTabelle_14
         Ssql = Ssql & vbCrLf & " ,QuotaDeduzione float   NULL"
         Ssql = Ssql & vbCrLf & " ,IdSedeCompetenza int NULL"
         Ssql = Ssql & vbCrLf & " ,IdSedeAmm int NULL"
-        ' idpagamento is NOT NULL with default 1, while partitadoppia allows NULL. A copied row
-        ' carrying NULL fails instead of taking the default.
-        Ssql = Ssql & vbCrLf & " ,idpagamento int NOT NULL  DEFAULT ((1))"
+        Ssql = Ssql & vbCrLf & " ,idpagamento int NULL  DEFAULT ((1))"
         Ssql = Ssql & vbCrLf & " ,IdPrevidenza int NULL"
         Ssql = Ssql & vbCrLf & " ,IdImpegnoDettaglio int NULL"
         Ssql = Ssql & vbCrLf & " ,Seleziona bit NOT NULL  DEFAULT (0)"

@@ -5,7 +5,7 @@ Imports Xunit
 ''' Jobs that copy postings, whose idpagamento the entry forms and the split leave NULL, into a
 ''' table or work table of their own, on a new company as run.sh makes it (AziendaNuova) with the
 ''' offices, projects and accounts of Contabilita, a cost account and the transit account of the
-''' splits: a second split of a split cost, the correction of a split.
+''' splits: a second split of a split cost, the correction of a split, the extra ledger's start.
 ''' </summary>
 Public Class Issue46Tests
     Inherits Contabilita
@@ -99,5 +99,38 @@ Public Class Issue46Tests
         Assert.DoesNotContain(messaggi, Function(m) m.Contains("NULL"))
         ' The share is posted again over the origin's two cost lines, 60 and 40 of 100.
         Assert.Equal("400:24-0 400:36-0 500:0-60", Movimenti(numero))
+    End Sub
+
+    ''' <summary>Budgets > Report Extra-Accounting (Gestione_BudgetReportAndSALExtra) > Inizializza
+    ''' (Command36), Yes to replacing: a rent posted by the journal entry (I_partita_doppia_ConValuta)
+    ''' is copied into the extra ledger.</summary>
+    <Fact>
+    Public Sub InizializzaCopiaNelLibroExtraUnaPrimaNota()
+        Dim f = Apri("I_partita_doppia_ConValuta")
+        Controllo(f, "Data").Text = "15/03/2024"
+        Scegli(f, "DcProgetto", 10000001)
+        Controllo(f, "Data_report").Text = "15/03/2024"
+        Azienda.ModaliChiuse(Sub() Azienda.Evento(Controllo(f, "Data_report"), "OnKeyPress", New KeyPressEventArgs(ChrW(13))))
+        Scegli(f, "DataCombo3", 1001)
+        For Each riga In {New String() {"400", "Eurodepositi"}, New String() {"100", "Europrelievi"}}
+            Azienda.ModaliChiuse(Sub()
+                                     Scegli(f, "DCBItem", CInt(riga(0)))
+                                     Controllo(f, "Description").Text = "Affitto marzo"
+                                     Controllo(f, riga(1)).Text = "250"
+                                     Azienda.Evento(Controllo(f, riga(1)), "OnKeyPress", New KeyPressEventArgs(ChrW(13)))
+                                 End Sub)
+        Next
+        Clic(f, "Command1")
+        Dim numero = Ultima()
+        Azienda.ChiudiForm()
+        Azienda.Sql(Ditta.Db, "update progetti set Description = @p0, IdDateStart = @p1, IdDateEnd = @p2, IdDateProroga = @p2 where ID = 10000001", "BudgetRoma", New Date(2024, 1, 1), New Date(2024, 12, 31))
+        Azienda.Chiama("funzioniSynchroTabelleStandard", "CreaTabellaBudget", "BudgetRoma")
+        Azienda.Campo("VariabiliComuni", "Id_Progetto") = 10000001.0
+        Dim report = Apri("Gestione_BudgetReportAndSALExtra")
+        Controllo(report, "DataInizio").Text = "01/01/2024"
+        Controllo(report, "DataFine").Text = "31/12/2024"
+        Si(Sub() Azienda.Evento(Controllo(report, "Command36"), "OnClick", EventArgs.Empty))
+        Dim righe = Azienda.Sql(Ditta.Db, "select idconto, eurodepositi, europrelievi from partitadoppiaExtra where numerotransazione = @p0 order by idconto", numero)
+        Assert.Equal("100:0-250 400:250-0", String.Join(" ", righe.Rows.Cast(Of DataRow).Select(Function(x) x(0) & ":" & CDec(x(1)).ToString("0") & "-" & CDec(x(2)).ToString("0"))))
     End Sub
 End Class
