@@ -173,7 +173,7 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
 		On Error Resume Next
 		Ridimensiona_dettaglio()
 	End Sub
-	Private Sub Ref_Nr_KeyPress(ByVal eventSender As Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs)
+	Private Sub Ref_Nr_KeyPress(ByVal eventSender As Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles Ref_Nr.KeyPress
 		Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
 		' Enter (13) or Tab (9) saves the line. Handled stops the key from reaching the box.
 		If KeyAscii = 13 Or KeyAscii = 9 Then
@@ -199,7 +199,7 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
 			
 		End If
 	End Sub
-	Private Sub Ref_Nr_Leave(ByVal eventSender As Object, ByVal eventArgs As System.EventArgs)
+	Private Sub Ref_Nr_Leave(ByVal eventSender As Object, ByVal eventArgs As System.EventArgs) Handles Ref_Nr.Leave
 		On Error Resume Next
 		' The same 50-character limit applies when the box is left without Enter or Tab.
 		If Len(Ref_Nr.Text) > 50 Then

@@ -359,12 +359,12 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
         IrpefNetta.Text = FormatNumber(CDbl(IrpefNetta.Text) + 0 + (CDbl(ImpIrpef7.Text) + 0),
                   2)
     End Sub
-    Private Sub AlInps_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub AlInps_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles AlInps.Enter
         With AlInps
             .Select(0, Len(.Text))
         End With
     End Sub
-    Private Sub AlInps_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub AlInps_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles AlInps.KeyPress
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
         ' Tab fills in default rates and keeps the focus on AlInps. It does not compute the total.
         If KeyAscii = 9 Then
@@ -425,7 +425,7 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
         End If
 
     End Sub
-    Private Sub AlInail_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub AlInail_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles AlInail.Enter
         With AlInail
             .Select(0, Len(.Text))
         End With

@@ -3,7 +3,7 @@ Option Explicit On
 Partial Friend Class Gestionebustepagadipendentiinserimento_14
 	Inherits System.Windows.Forms.Form
 
-	Private Sub AlInail_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs)
+	Private Sub AlInail_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles AlInail.KeyPress
 		Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
 		' Tab only fills empty fields with 1 and keeps focus on the rate. The total is recomputed
 		' only on Enter.
@@ -476,7 +476,7 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
 		Close_rrcd()
 
 	End Sub
-	Private Sub Command3_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+	Private Sub Command3_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command3.Click
 		If AB_Cancella = False Then
 			MsgBox(S_NonAutorizzato)
 			Exit Sub
@@ -502,12 +502,12 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
 		Close_rrcd()
 		Me.Close()
 	End Sub
-	Private Sub Databusta_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+	Private Sub Databusta_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Databusta.Enter
 		With Databusta
 			.Select(0, Len(.Text))
 		End With
 	End Sub
-	Private Sub Databusta_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs)
+	Private Sub Databusta_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles Databusta.KeyPress
 		Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
 		Dim FormattaOk As Boolean
 		If KeyAscii = 13 Then
@@ -552,7 +552,7 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
 			DataReport.Focus()
 		End If
 	End Sub
-	Private Sub Databusta_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+	Private Sub Databusta_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Databusta.Leave
 		DataReport.Enabled = True
 	End Sub
 End Class

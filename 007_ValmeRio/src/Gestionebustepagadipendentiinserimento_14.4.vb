@@ -278,13 +278,13 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
 		End If
 	End Sub
 	
-	Private Sub Eurodepositi_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+	Private Sub Eurodepositi_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Eurodepositi.Enter
 		With Eurodepositi
 			.Select(0, Len(.Text))
 		End With
 	End Sub
 	
-	Private Sub Eurodepositi_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs)
+	Private Sub Eurodepositi_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles Eurodepositi.KeyPress
 		Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
 		
 		If KeyAscii = 13 Or KeyAscii = 9 Then

@@ -25,14 +25,14 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
         DataCombo2.Text = ""
         DcProgetto.Text = CaricaValoriControlli.CaricaValore("progetti", "titolobreve", "id", C_ProgettoRendiconto)
     End Sub
-    Private Sub Gestionebustepagadipendentiinserimento_FormClosed(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosedEventArgs)
+    Private Sub Gestionebustepagadipendentiinserimento_FormClosed(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         ' Errors while resetting N_transizione or in Back_Form are passed over, so closing the
         ' form does not raise.
         On Error Resume Next
         N_transizione = 0
         Back_Form()
     End Sub
-    Private Sub ImponibileInail_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub ImponibileInail_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ImponibileInail.Enter
         ' An empty base is prefilled from gross pay. Selecting all the text lets typing replace
         ' the suggestion.
         If IsNt(ImponibileInail.Text) Then ImponibileInail.Text = FormatNumber(Emolumentolordo.Text, 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
@@ -40,7 +40,7 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
             .Select(0, Len(.Text))
         End With
     End Sub
-    Private Sub ImponibileInail_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub ImponibileInail_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles ImponibileInail.KeyPress
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
         ' Enter is consumed and moves on to the rate field. Order of fields: INPS base, INPS rate,
         ' INAIL base, INAIL rate.
@@ -54,14 +54,14 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
             AlInail.Focus()
         End If
     End Sub
-    Private Sub ImponibileInps_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub ImponibileInps_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ImponibileInps.Enter
         ' An empty base is prefilled from gross pay, the same as the insurance base.
         If IsNt(ImponibileInps.Text) Then ImponibileInps.Text = FormatNumber(Emolumentolordo.Text, 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
         With ImponibileInps
             .Select(0, Len(.Text))
         End With
     End Sub
-    Private Sub ImponibileInps_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub ImponibileInps_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles ImponibileInps.KeyPress
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
         If KeyAscii = 13 Then
             eventArgs.Handled = True
@@ -73,12 +73,12 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
             AlInps.Focus()
         End If
     End Sub
-    Private Sub InailDatore_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub InailDatore_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles InailDatore.Enter
         With InailDatore
             .Select(0, Len(.Text))
         End With
     End Sub
-    Private Sub InailDatore_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub InailDatore_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles InailDatore.KeyPress
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
         If KeyAscii = 13 Then
             eventArgs.Handled = True
@@ -95,14 +95,14 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
             AltriFondiDipendente.Focus()
         End If
     End Sub
-    Private Sub InailDipendente_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub InailDipendente_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles InailDipendente.Enter
         ' The slip total is refreshed before the employee share is edited.
         Totale_busta()
         With InailDipendente
             .Select(0, Len(.Text))
         End With
     End Sub
-    Private Sub InailDipendente_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub InailDipendente_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles InailDipendente.KeyPress
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
         If KeyAscii = 13 Then
             eventArgs.Handled = True
@@ -129,12 +129,12 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
         End If
     End Sub
 
-    Private Sub AltriFondiDatore_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub AltriFondiDatore_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles AltriFondiDatore.Enter
         With AltriFondiDatore
             .Select(0, Len(.Text))
         End With
     End Sub
-    Private Sub AltriFondiDatore_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub AltriFondiDatore_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles AltriFondiDatore.KeyPress
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
         If KeyAscii = 13 Then
             eventArgs.Handled = True
@@ -154,7 +154,7 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
     ''' On entering, the slip total is refreshed and every project line's share of gross pay is
     ''' rewritten.
     ''' </summary>
-    Private Sub AltriFondiDipendente_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub AltriFondiDipendente_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles AltriFondiDipendente.Enter
         Dim ConnessioneLocale As String
         Totale_busta()
         With AltriFondiDipendente
@@ -190,7 +190,7 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
         On Error Resume Next
         Call Ridimensiona_dettaglio()
     End Sub
-    Private Sub AltriFondiDipendente_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub AltriFondiDipendente_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles AltriFondiDipendente.KeyPress
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
         If KeyAscii = 13 Then
             eventArgs.Handled = True
@@ -211,12 +211,12 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
             AltriFondiDatore.Focus()
         End If
     End Sub
-    Private Sub InpsDatore_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub InpsDatore_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles InpsDatore.Enter
         With InpsDatore
             .Select(0, Len(.Text))
         End With
     End Sub
-    Private Sub InpsDatore_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub InpsDatore_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles InpsDatore.KeyPress
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
         ' Key 9 jumps straight to QuotaInps without formatting the amount.
         If KeyAscii = 9 Then
@@ -237,7 +237,7 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
     ''' On entering, the slip total is refreshed and every project line's share of gross pay is
     ''' rewritten.
     ''' </summary>
-    Private Sub InpsDipendente_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub InpsDipendente_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles InpsDipendente.Enter
         Dim ConnessioneLocale As String
         Totale_busta()
         With InpsDipendente
@@ -269,7 +269,7 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
         On Error Resume Next
         Call Ridimensiona_dettaglio()
     End Sub
-    Private Sub InpsDipendente_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub InpsDipendente_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles InpsDipendente.KeyPress
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
         ' Key 9 keeps focus on this field instead of moving on.
         If KeyAscii = 9 Then

@@ -127,7 +127,7 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
     ''' <summary>
     ''' Selects the whole amount, so a new entry replaces it.
     ''' </summary>
-    Private Sub ImpIrpef0_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub ImpIrpef0_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ImpIrpef0.Enter
 
 
         With ImpIrpef0
@@ -139,7 +139,7 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
     ''' <summary>
     ''' Only Enter commits the amount; other keys are typed normally.
     ''' </summary>
-    Private Sub ImpIrpef0_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub ImpIrpef0_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles ImpIrpef0.KeyPress
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
         If KeyAscii = 13 Then
             eventArgs.Handled = True
@@ -195,7 +195,7 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
             End If
         End If
     End Sub
-    Private Sub ImpIrpef1_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub ImpIrpef1_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ImpIrpef1.Enter
 
 
         With ImpIrpef1
@@ -204,7 +204,7 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
 
     End Sub
 
-    Private Sub ImpIrpef1_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub ImpIrpef1_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles ImpIrpef1.KeyPress
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
         If KeyAscii = 13 Then
             eventArgs.Handled = True
@@ -250,7 +250,7 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
             End If
         End If
     End Sub
-    Private Sub ImpIrpef2_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub ImpIrpef2_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ImpIrpef2.Enter
 
 
         With ImpIrpef2
@@ -259,7 +259,7 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
 
     End Sub
 
-    Private Sub ImpIrpef2_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub ImpIrpef2_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles ImpIrpef2.KeyPress
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
         If KeyAscii = 13 Then
             eventArgs.Handled = True
@@ -305,7 +305,7 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
             End If
         End If
     End Sub
-    Private Sub ImpIrpef3_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub ImpIrpef3_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ImpIrpef3.Enter
 
 
         With ImpIrpef3
@@ -314,7 +314,7 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
 
     End Sub
 
-    Private Sub ImpIrpef3_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub ImpIrpef3_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles ImpIrpef3.KeyPress
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
         If KeyAscii = 13 Then
             eventArgs.Handled = True
@@ -360,7 +360,7 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
             End If
         End If
     End Sub
-    Private Sub ImpIrpef4_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub ImpIrpef4_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ImpIrpef4.Enter
 
 
         With ImpIrpef4
@@ -369,7 +369,7 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
 
     End Sub
 
-    Private Sub ImpIrpef4_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub ImpIrpef4_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles ImpIrpef4.KeyPress
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
         If KeyAscii = 13 Then
             eventArgs.Handled = True
@@ -415,7 +415,7 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
             End If
         End If
     End Sub
-    Private Sub ImpIrpef5_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub ImpIrpef5_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ImpIrpef5.Enter
 
 
         With ImpIrpef5
@@ -424,7 +424,7 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
 
     End Sub
 
-    Private Sub ImpIrpef5_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub ImpIrpef5_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles ImpIrpef5.KeyPress
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
         If KeyAscii = 13 Then
             eventArgs.Handled = True

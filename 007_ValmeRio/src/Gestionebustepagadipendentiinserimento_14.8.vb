@@ -32,13 +32,13 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
         End If
     End Sub
 
-    Private Sub ImpIrpef6_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub ImpIrpef6_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ImpIrpef6.Enter
         With ImpIrpef6
             .Select(0, Len(.Text))
         End With
     End Sub
 
-    Private Sub ImpIrpef6_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub ImpIrpef6_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles ImpIrpef6.KeyPress
         Dim KeyAscii As Short = CShort(Asc(eventArgs.KeyChar))
         If KeyAscii = 13 Then
             eventArgs.Handled = True
@@ -89,13 +89,13 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
         End If
     End Sub
 
-    Private Sub ImpIrpef7_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub ImpIrpef7_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ImpIrpef7.Enter
         With ImpIrpef7
             .Select(0, Len(.Text))
         End With
     End Sub
 
-    Private Sub ImpIrpef7_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub ImpIrpef7_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles ImpIrpef7.KeyPress
         Dim KeyAscii As Short = CShort(Asc(eventArgs.KeyChar))
         If KeyAscii = 13 Then
             eventArgs.Handled = True
@@ -142,13 +142,13 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
         End If
     End Sub
 
-    Private Sub QuotaInail_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub QuotaInail_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles QuotaInail.Enter
         With QuotaInail
             .Select(0, Len(.Text))
         End With
     End Sub
 
-    Private Sub QuotaInail_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub QuotaInail_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles QuotaInail.KeyPress
         Dim KeyAscii As Short = CShort(Asc(eventArgs.KeyChar))
         If KeyAscii = 13 Then
             eventArgs.Handled = True
@@ -335,13 +335,13 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
             TotaleAltriFondi.Text = FormatNumber(TotaleGenerale, 2)
         End If
     End Sub
-    Private Sub QuotaInps_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub QuotaInps_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles QuotaInps.Enter
         With QuotaInps
             .Select(0, Len(.Text))
         End With
     End Sub
 
-    Private Sub QuotaInps_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub QuotaInps_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles QuotaInps.KeyPress
         Dim KeyAscii As Short = CShort(Asc(eventArgs.KeyChar))
 
         ' Tab only fills in the default shares and keeps focus here. The key is not marked
