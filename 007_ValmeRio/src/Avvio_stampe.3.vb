@@ -204,8 +204,8 @@ uscita:
                 Dim ImportoLordo As Double
                 Dim Dta As Date
 
-                ' The amount and date go to F_CambioInforEuro as variables and are written back to
-                ' the row after the call. Whatever they hold after the call is what the row keeps.
+                ' The amount goes to F_CambioInforEuro in parentheses, as a copy, so it comes back
+                ' unchanged and the row keeps the original figure until it is converted below.
                 ImportoLordo = rrcd1!NettoInBusta
 
                 Dta = rrcd1!databusta
@@ -214,14 +214,14 @@ uscita:
                 Dim TassoCambio As Decimal
 
                 'Define Value  Tasso
-                TassoCambio = F_CambioInforEuro(ImportoLordo, Dta, StringaValuta(rrcd1!IdValuta))
+                TassoCambio = F_CambioInforEuro((ImportoLordo), Dta, StringaValuta(rrcd1!IdValuta))
                 rrcd1!databusta = Dta
                 rrcd1!NettoInBusta = ImportoLordo
 
 
                 ' Tasso is the original amount divided by the converted one. For example, 1200 /
-                ' 1000 = 1.2. It must be computed before 202 overwrites NettoInBusta with the
-                ' converted value.
+                ' 1000 = 1.2. It must be computed before NettoInBusta is overwritten with the
+                ' converted value below.
                 If Not IsNt(TassoCambio) Then
                     rrcd1.Fields("Tasso").Value = rrcd1!NettoInBusta / TassoCambio
                 Else
@@ -264,7 +264,7 @@ uscita:
                 Dim TassoCambio2 As Decimal
 
                 'Define Value  Tasso
-                TassoCambio2 = F_CambioInforEuro(ImportoLordo2, dta2, StringaValuta(rrcd1!IdValuta))
+                TassoCambio2 = F_CambioInforEuro((ImportoLordo2), dta2, StringaValuta(rrcd1!IdValuta))
                 rrcd1!databusta = dta2
                 rrcd1!CostoValProgetto = ImportoLordo2
                 rrcd1.Fields("CostoEuroProgetto").Value = TassoCambio2

@@ -3,7 +3,7 @@ Imports Xunit
 
 ''' <summary>
 ''' Issue 47: the head office's payslip entry, whose line and amount boxes had event methods that
-''' nothing joined.
+''' nothing joined, and the payslip print of a payslip in a currency.
 ''' </summary>
 Public Class SvisteIssue47aTests
     Inherits Contabilita
@@ -50,6 +50,34 @@ Public Class SvisteIssue47aTests
         Assert.Equal("1000 R1", String.Join(" ", Azienda.Sql(Ditta.Db, "select d.EuroDepositi, d.Ref_Nr from bustedettaglio d join bustetesta t on t.IdBusta = d.IdBusta where t.IDContatto = 4002").Rows(0).ItemArray.Select(Function(v) If(TypeOf v Is Decimal, CDec(v).ToString("0"), v))))
         Clic(f, "Command7")
         Assert.True(Azienda.Visibile("I_partita_doppia_ConValuta"))
+    End Sub
+
+    ''' <summary>Print menu (Avvio_1 Command5), Command40 (staff cost by project), Yes to reload, year
+    ''' 2024: a payslip in KES of net 14000 with a line of 28000 KES (200 euro as posted), at 140 KES
+    ''' to the euro, is printed at rate 140 with its line's 28000 KES beside the euro figures.</summary>
+    <Fact>
+    Public Sub LaStampaDiUnaBustaInValutaTieneValutaETasso()
+        Azienda.Sql(Ditta.Db, "insert into CambiInfoEuro (IsoValuta, Inizio, Fine, Tasso) values (@p0, @p1, @p2, 140)", "KES", New Date(2024, 1, 1), New Date(2024, 12, 31))
+        Azienda.Sql(Ditta.Db, "insert into bustetesta (IdBusta, IDContatto, Debito_Credito, DataBusta, DataReport, IdValuta, NumeroTransazione, NettoInBusta, AltreTrattenute) values (901, 4003, 'Debito', @p0, @p0, 1002, 901, 14000, 0)", New Date(2024, 3, 15))
+        Azienda.Sql(Ditta.Db, "insert into bustedettaglio (IdBusta, IdProgetto, IDConto, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi, Description) values (901, 10000002, 100, 28000, 0, 200, 0, @p0)", "Stipendio")
+        Azienda.Campo("AbilitazioneUtente", "AB_Personale") = True
+        Clic(Apri("Avvio_1"), "Command5")
+        ' The year asked by the InputBox, typed and confirmed.
+        Dim anno As New Timer With {.Interval = 300}
+        AddHandler anno.Tick, Sub()
+                                  For Each d In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso x.AcceptButton IsNot Nothing AndAlso x.GetType().Name <> "MessageBoxForm").ToList()
+                                      d.Controls.OfType(Of TextBox)().Single().Text = "2024"
+                                      d.AcceptButton.PerformClick()
+                                  Next
+                              End Sub
+        anno.Start()
+        Try
+            Clic(Azienda.Maschera("Avvio_stampe"), "Command40")
+        Finally
+            anno.Dispose()
+        End Try
+        Dim r = Azienda.Sql(Ditta.Db, "select Tasso, NettoInBusta, CostoValProgetto, CostoEuroProgetto from tmpStampaBusteProgetti where IdValuta = 1002").Rows(0)
+        Assert.Equal("140 100 28000 200", String.Join(" ", r.ItemArray.Select(Function(v) CDec(v).ToString("0"))))
     End Sub
 
     Private Shared Sub Sceglie(f As Form, combo As String, valore As Object)
