@@ -113,7 +113,7 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
         End If
     End Sub
 
-    Private Sub Option10_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub Option10_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Option10.CheckedChanged
         ' The other two options are cleared by hand. Their own handlers then see Checked = False
         ' and do nothing, so CaricaConti runs once for the chosen option.
         If eventSender.Checked Then
@@ -124,7 +124,7 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
         End If
     End Sub
 
-    Private Sub Option11_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub Option11_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Option11.CheckedChanged
         If eventSender.Checked Then
             Option10.Checked = False
             Option12.Checked = False
@@ -133,7 +133,7 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
         End If
     End Sub
 
-    Private Sub Option12_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub Option12_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Option12.CheckedChanged
         If eventSender.Checked Then
             Option10.Checked = False
             Option11.Checked = False

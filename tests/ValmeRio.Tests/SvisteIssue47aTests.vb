@@ -16,7 +16,8 @@ Public Class SvisteIssue47aTests
     ''' <summary>Payslip entry at the head office (Gestionebustepagadipendentiinserimento_14), typed as
     ''' the user types it: an employee, the date, a line of 1000 on the salary account (amount,
     ''' Enter, reference, Enter), INPS on a base of 1000 at 30 % with the employee's share 0,3,
-    ''' IRPEF 150, Command2. The line, the INPS split and the net of 760 reach the books; Command7
+    ''' IRPEF 150, Command2. The line, the INPS split and the net of 760 reach the books; Option11
+    ''' lists the accounts by name; Command7
     ''' closes it back to the journal menu that opened it (Command59).</summary>
     <Fact>
     Public Sub UnaBustaInSedeRegistraLaRigaEGliImporti()
@@ -48,6 +49,10 @@ Public Class SvisteIssue47aTests
         Assert.Equal("760 90 210", String.Join(" ", n.ItemArray.Skip(1).Select(Function(v) CDec(v).ToString("0"))))
         Assert.Equal("300:0-760 310:0-150 320:0-300 340:210-0 400:1000-0", Movimenti(n(0)))
         Assert.Equal("1000 R1", String.Join(" ", Azienda.Sql(Ditta.Db, "select d.EuroDepositi, d.Ref_Nr from bustedettaglio d join bustetesta t on t.IdBusta = d.IdBusta where t.IDContatto = 4002").Rows(0).ItemArray.Select(Function(v) If(TypeOf v Is Decimal, CDec(v).ToString("0"), v))))
+        ' Option11 lists the accounts by name, where the default Option10 puts the report code first.
+        CType(Controllo(f, "Option11"), RadioButton).Checked = True
+        Sceglie(f, "DCBItem", 400)
+        Assert.Equal("Stipendi B.9.1", Controllo(f, "DCBItem").Text)
         Clic(f, "Command7")
         Assert.True(Azienda.Visibile("I_partita_doppia_ConValuta"))
     End Sub
