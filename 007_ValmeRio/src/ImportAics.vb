@@ -172,7 +172,7 @@ L0:
             rrcd1.Fields("IdConto").Value = rrcd0.Fields("IdConto").Value
             ' CDiretto is stored as a 0/1 flag; any nonzero staging value becomes 1.
             rrcd1.Fields("CDiretto").Value = 0
-            If rrcd0.Fields("CDiretto").Value <> 0 Then
+            If Not IsDBNull(rrcd0.Fields("CDiretto").Value) AndAlso rrcd0.Fields("CDiretto").Value <> 0 Then
                 rrcd1.Fields("CDiretto").Value = 1
             End If
             rrcd1.Update()
