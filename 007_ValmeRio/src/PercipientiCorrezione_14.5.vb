@@ -267,7 +267,7 @@ no:
         rrcd4.Fields("DataPercipienti").Value = DataPercipienti.Text
         rrcd4.Fields("idsedeamm").Value = C_SedeAmm
         rrcd4.Fields("DataFattura").Value = DataFattura.Text
-        rrcd4.Fields("NumerofatturaAcquisto").Value = NumeroFattura.Text
+        rrcd4.Fields("Numerofattura").Value = NumeroFattura.Text
         ' An invalid report date leaves the stored one unchanged.
         If IsDate(Me.DataReport.Text) Then
             rrcd4.Fields("DataReport").Value = Me.DataReport.Text
