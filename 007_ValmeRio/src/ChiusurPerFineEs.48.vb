@@ -178,7 +178,6 @@ L0:
 
                         N_RigaGDC = DataGridDiffC.Rows(DataGridDiffC.CurrentRow.Index).Cells("IdTransazione").Value
 
-                        controllo = DataGridDiffC.Rows(DataGridDiffC.CurrentRow.Index).Cells("Sel").Value
                         ' A checked cell converts to -1, so it is stored as 1 to match the Sel = 1
                         ' filter in CalcolaTotaliGDC.
                         If controllo < 0 Then controllo = 1

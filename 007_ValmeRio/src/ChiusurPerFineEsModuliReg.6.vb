@@ -42,7 +42,7 @@ Partial Module ChiusurPerFineEsModuliReg
             rrcd4.Fields("Spunta").Value = 0
             rrcd4.Fields("definito").Value = -1
             rrcd4.Fields("Correzione").Value = 0
-            rrcd4.Fields("idContatto").Value = DataGridDiffC.Rows(C_rig).Cells("idContatto").Value
+            rrcd4.Fields("idContatto").Value = 0
 
             rrcd4.Fields("idprogettorendiconto").Value = DataGridDiffC.Rows(C_rig).Cells("idprogettorendiconto").Value
 
