@@ -538,14 +538,24 @@ Partial Friend Class FrmDatiAzienda
         End If
         ' This form always writes 0 here.
         rrcd1.Fields("idtipoazienda").Value = 0
-        ' These are written unconditionally, so an empty box stores an empty string.
+        ' These are written unconditionally, so an empty box stores an empty string (0 for the
+        ' capital).
+        rrcd1.Fields("ModuloFattura").Value = Check1.CheckState
+        rrcd1.Fields("OrganoGoverno").Value = OrganoGoverno.Text
+        rrcd1.Fields("RappresentanteLegale").Value = RappresentanteLegale.Text
+        rrcd1.Fields("CFRappresentanteLegale").Value = CFRappresentanteLegale.Text
+        rrcd1.Fields("CapitaleSociale").Value = IIf(IsNt(CapitaleSociale.Text), 0, CapitaleSociale.Text)
+        rrcd1.Fields("SocioUnico").Value = SocioUnico.CheckState
+        rrcd1.Fields("SezioneRU").Value = SezioneRU.Text
+        rrcd1.Fields("NumeroREA").Value = NumeroREA.Text
+        rrcd1.Fields("IdPaese").Value = IdPaese.Text
         rrcd1.Fields("Codice_FattEl").Value = Codice_FattEl.Text
         rrcd1.Fields("CodiceINPS").Value = CodiceINPS.Text
         rrcd1.Fields("CodiceINAIL").Value = CodiceINAIL.Text
         rrcd1.Fields("StatoLiquidazione").Value = StatoLiquidazione.Text
         ' RegimeFiscale holds the code chosen in DcFisco, and RegimeFisco holds the text shown in
         ' it.
-        rrcd1.Fields("RegimeFiscale").Value = C_RegimeFiscale
+        rrcd1.Fields("RegimeFiscale").Value = C_RegimeFiscale & ""
         rrcd1.Fields("RegimeFisco").Value = DcFisco.Text
         rrcd1.Fields("AttivitaIG").Value = AttivitaIG.Text
         rrcd1.Fields("Attivita").Value = Attivita.Text
@@ -637,9 +647,8 @@ Partial Friend Class FrmDatiAzienda
         End If
         If IsNt(rwvs.Fields("Intestatario").Value) = False Then Intestatario.Text = rwvs.Fields("Intestatario").Value
         If IsNt(rwvs.Fields("Banca").Value) = False Then Banca.Text = rwvs.Fields("Banca").Value
-        ' From here on the columns are read without the IsNt guard, so each one must hold a value.
-        ' A Null raises an error that leaves this procedure, and the caller's On Error Resume Next
-        ' carries on after the call.
+        ' From here on the columns are read without the IsNt guard: Salvataggio writes each of
+        ' them, so a row it saved holds a value in every one.
         Check1.CheckState = rwvs.Fields("ModuloFattura").Value
         OrganoGoverno.Text = rwvs.Fields("OrganoGoverno").Value
         RappresentanteLegale.Text = rwvs.Fields("RappresentanteLegale").Value

@@ -355,6 +355,7 @@ Friend Class FrmDatiAzienda
                 If IsNt(Codice_fiscale.Text) = False Then rrcd1("Codicefiscale").Value = Codice_fiscale.Text
                 If IsNt(p_iva.Text) = False Then rrcd1("PartitaIva").Value = p_iva.Text
                 rrcd1("idtipoazienda").Value = 0
+                rrcd1("ModuloFattura").Value = Check1.CheckState
 
                 rrcd1.Update()
                 rrcd1.Close()
