@@ -45,7 +45,11 @@ Friend Class Avvio_Azienda
                 If IsNt(Nome_Db) Then
                 Else
                     Stringa = Leggi_Server() & "DATABase=" & Nome_Db
+                    Err.Clear()
+                    On Error Resume Next
                     Cn.Open(Stringa)
+                    Return_Renamed = (Err.Number <> 0)
+                    On Error GoTo 0
                     If Return_Renamed Then
                     Else
                         Cn.Close()
