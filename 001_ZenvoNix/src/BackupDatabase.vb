@@ -19,9 +19,9 @@ L0:
         Cn_Aziende.Execute(Sql)
         Exit Sub
 L1:
-        ' The failed statement is saved; Resume L0 then rebuilds and runs it again.
+        ' The failed statement is saved; Resume Next then leaves the sub.
         SalvaInTxtComando(Sql)
-        Resume L0
+        Resume Next
     End Sub
     Private Sub ObjBackup_Complete(ByVal message As String)
 
