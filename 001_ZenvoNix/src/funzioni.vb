@@ -34,6 +34,8 @@ Module funzioni
         rsTemp.Open("SELECT * FROM master.dbo.sysdatabases order by dbid asc", cnCnx, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockReadOnly)
         If Not rsTemp.EOF Then
             Stringa = rsTemp.Fields("FileName").Value
+        Else
+            Stringa = ""
         End If
         rsTemp.Close()
         Dim N As Object, M As Integer
@@ -55,11 +57,11 @@ Module funzioni
         cnCnx.Close()
 
         Exit Function
-' Resume Next carries on with the statement after the failing one, so the remaining steps still
-' run after the message.
+' On an error the message is shown and an empty folder is returned.
 Err_:
         MsgBox(Err.Description)
-        Resume Next
+        IndirizzoDbSql = ""
+        Exit Function
     End Function
     ''' <summary>
     ''' Returns 1 to 7 with Sunday as 1; 1 is also the default.
