@@ -19,6 +19,7 @@ Module modUtility
 
             Case "ComboBox"
                 Dim varToTestStr As String
+                varToTest = CStr(varToTest.Text)
                 varToTestStr = varToTest
                 If varToTestStr = Nothing Then IsNt = True
                 ' Non-blank text is first marked filled, and the later checks only ever switch it
