@@ -70,6 +70,19 @@ Module AbilitazioneUtente
             End If
             Exit Sub
         End If
+        Amministratore = False
+        AB_Inserisci = False
+        AB_Cancella = False
+        AB_Iva = False
+        AB_Bilancio = False
+        AB_DataBilancio = False
+        AB_Personale = False
+        AB_ArchivioStoria = False
+        AB_PFinanza = False
+        AB_Synchro = False
+        AB_EmettiPagamenti = False
+        AB_Progetta = False
+        AB_Disabilita = False
         Amministratore = rrcd1.Fields("Administrator").Value
         AB_Inserisci = rrcd1.Fields("A_Inserisci").Value
         AB_Cancella = rrcd1.Fields("A_Cancella").Value
@@ -82,7 +95,7 @@ Module AbilitazioneUtente
         AB_Synchro = rrcd1.Fields("A_Synchro").Value
         AB_EmettiPagamenti = rrcd1.Fields("A_EmettiPagamenti").Value
 
-        AB_Progetta = True
+        AB_Progetta = rrcd1.Fields("A_Progetta").Value
 
 
         AB_Disabilita = rrcd1.Fields("Disabilita").Value

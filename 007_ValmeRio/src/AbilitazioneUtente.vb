@@ -78,6 +78,19 @@ Friend Module AbilitazioneUtente
                 End If
 
             Else
+                Amministratore = False
+                AB_Inserisci = False
+                AB_Cancella = False
+                AB_Iva = False
+                AB_Bilancio = False
+                AB_DataBilancio = False
+                AB_Personale = False
+                AB_ArchivioStoria = False
+                AB_PFinanza = False
+                AB_Synchro = False
+                AB_EmettiPagamenti = False
+                AB_Progetta = False
+                AB_Disabilita = False
                 Amministratore = rrcd1.Fields.Item("Administrator").Value
                 AB_Inserisci = rrcd1.Fields.Item("A_Inserisci").Value
                 AB_Cancella = rrcd1.Fields.Item("A_Cancella").Value
@@ -89,7 +102,7 @@ Friend Module AbilitazioneUtente
                 AB_PFinanza = rrcd1.Fields.Item("A_PFinanza").Value
                 AB_Synchro = rrcd1.Fields.Item("A_Synchro").Value
                 AB_EmettiPagamenti = rrcd1.Fields.Item("A_EmettiPagamenti").Value
-                AB_Progetta = True
+                AB_Progetta = rrcd1.Fields.Item("A_Progetta").Value
                 AB_Disabilita = rrcd1.Fields.Item("Disabilita").Value
 
                 rrcd1.Update()
