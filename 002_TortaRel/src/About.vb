@@ -92,7 +92,7 @@ Friend Class About
         EseguiSqlComm(sql)
         rrcd1.Open("AbilitazioneAccessi", cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         On Error Resume Next
-        If rrcd1.EOF Then
+        If rrcd1.State = ObjectStateEnum.adStateOpen AndAlso rrcd1.EOF Then
             Amministratore = True
             AB_Inserisci = True
             AB_Cancella = True
