@@ -179,7 +179,7 @@ Module ApriDbSede
         S_C_Temp = "Driver=SQL Server;Server=" & Nome_ServerLocal & ";"
         S_C_Temp = S_C_Temp & "UID=;"
         S_C_Temp = S_C_Temp & "PWD=;"
-        S_C_Temp = S_C_Temp & "Thrusted connection=true;"
+        S_C_Temp = S_C_Temp & "Trusted_Connection=yes;"
         S_C_Temp = S_C_Temp & "database=CoGeDatiTemp"
 
         On Error Resume Next
@@ -284,9 +284,10 @@ L2:
 
             Else
                 sql = "Select * from link_programma "
-                sql = sql & " where  "
+                sql = sql & " where 1 = 1 "
 
                 sql = sql & " ORDER By Id"
+                rs.Close()
                 rs.Open(sql, cn_Aziende, 3, 2)
                 If rs.EOF = False Then
                     C_sede_Sql = rs("id").Value
@@ -305,7 +306,7 @@ L2:
                 C_sede_Sql = rs("id").Value
             Else
                 sql = "Select * from link_programma "
-                sql = sql & " where  "
+                sql = sql & " where 1 = 1 "
 
                 sql = sql & " ORDER By Id"
                 rs.Close()
@@ -748,7 +749,6 @@ L1:
 
         'Torna a scrivere la tabella
         On Error GoTo L0
-        Errore = False
         cn_temp.Execute(sql)
 
         Exit Sub
@@ -770,7 +770,7 @@ L0:
                 Leggi_UID = ""
             Else
                 indice = InStr(Puntatore + 1, Stringa, ";")
-                Leggi_UID = Mid(Stringa, Puntatore + 1, indice - Puntatore - 1)
+                Leggi_UID = Mid(Stringa, Puntatore + 5, indice - Puntatore - 5)
             End If
             TastPremuto = Mid(Stringa, Puntatore + 5, 1)
 
@@ -781,7 +781,7 @@ L0:
                 Leggi_UID = ""
             Else
                 indice = InStr(Puntatore + 1, Stringa, ";")
-                Leggi_UID = Mid(Stringa, Puntatore + 1, indice - Puntatore - 1)
+                Leggi_UID = Mid(Stringa, Puntatore + 11, indice - Puntatore - 11)
             End If
             TastPremuto = Mid(Stringa, Puntatore + 11, 1)
         End If
@@ -797,13 +797,16 @@ L0:
         If IsNothing.IsNt(Puntatore) Then Puntatore = InStr(1, ConnServer, ";Password=")
 
 
-        sql = Mid(ConnServer, Puntatore + (Len(ConnServer) - Puntatore), 1)
-        If Mid(ConnServer, Puntatore + (Len(ConnServer) - Puntatore), 1) = ";" Then
+        Dim Inizio As Integer = Len(ConnServer)
+        If Puntatore > 0 Then Inizio = InStr(Puntatore + 1, ConnServer, "=") + 1
+
+        sql = Mid(ConnServer, Inizio, 1)
+        If Mid(ConnServer, Inizio, 1) = ";" Then
             Leggi_PWD = ""
 
         Else
             indice = InStr(Puntatore + 1, ConnServer, ";")
-            Leggi_PWD = Mid(ConnServer, Puntatore + 1, indice - Puntatore - 1)
+            Leggi_PWD = Mid(ConnServer, Inizio, indice - Inizio)
 
         End If
     End Function
@@ -826,7 +829,7 @@ L0:
 
         Stringa = NomePc
         Stringa = Controlla_Likestringa(Stringa)
-        sql = sql & vbCrLf & " Nometerminale like '" & Controlla_Likestringa(Stringa) & "'"
+        sql = sql & vbCrLf & " Nometerminale like '" & Stringa & "'"
 
         rs.Open(sql, cn_Aziende, 3, 2)
         If rs.EOF = False Then

@@ -165,7 +165,7 @@ Module ApriDbSede
 
         ' This uses Windows authentication against the local server name, not the string read from
         ' IndirizzoServerLocal.txt.
-        S_C_Temp = "Driver=SQL Server;Server=" & Nome_ServerLocal & ";UID=;PWD=;Thrusted connection=true;"
+        S_C_Temp = "Driver=SQL Server;Server=" & Nome_ServerLocal & ";UID=;PWD=;Trusted_Connection=yes;"
         S_C_Temp = S_C_Temp & "database=CoGeDatiTemp"
 
         On Error GoTo L0
@@ -945,10 +945,6 @@ L2:
 
 
         On Error GoTo L0
-        ' Errore is cleared just before the file-list insert. After the sub returns it shows only
-        ' whether that insert failed, and an earlier failure in the header steps is no longer
-        ' visible.
-        Errore = False
 
         cn_temp.Execute(Sql)
 

@@ -144,7 +144,7 @@ Module ApriDbSede
         Carica_SCTemp = True
 
         ' Nome_ServerLocal must already be set by Leggi_ServerLocal.
-        S_C_Temp = "Driver=SQL Server;Server=" & Nome_ServerLocal & ";UID=;PWD=;Thrusted connection=true;"
+        S_C_Temp = "Driver=SQL Server;Server=" & Nome_ServerLocal & ";UID=;PWD=;Trusted_Connection=yes;"
         S_C_Temp = S_C_Temp & "database=CoGeDatiTemp"
         On Error GoTo L0
 
@@ -252,8 +252,9 @@ L2:
                 C_sede_Sql = rst.Fields("id").Value
             Else
                 sql = "Select * from link_programma "
-                sql = sql & " where  "
+                sql = sql & " where 1 = 1 "
                 sql = sql & " ORDER By Id"
+                rst.Close()
                 rst.Open(sql, cn_Aziende, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
                 If Not rst.EOF Then
                     C_sede_Sql = rst.Fields("id").Value
@@ -272,8 +273,9 @@ L2:
                 C_sede_Sql = rst.Fields("id").Value
             Else
                 sql = "Select * from link_programma "
-                sql = sql & " where  "
+                sql = sql & " where 1 = 1 "
                 sql = sql & " ORDER By Id"
+                rst.Close()
                 rst.Open(sql, cn_Aziende, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
                 If Not rst.EOF Then
                     C_sede_Sql = rst.Fields("id").Value
