@@ -25,7 +25,7 @@ Module ApriOutlook
         End If
         If IsNothing.IsNt(sSubject) Then
         Else
-            sFullMail = sFullMail & "&subject=" & sSubject
+            sFullMail = sFullMail & "&subject=" & Uri.EscapeDataString(sSubject)
         End If
         If IsNothing.IsNt(NomeAttach) Then
         Else
@@ -35,16 +35,16 @@ Module ApriOutlook
         End If
         If IsNothing.IsNt(sBody) Then
         Else
-            sFullMail = sFullMail & "&body=" & sBody
+            sFullMail = sFullMail & "&body=" & Uri.EscapeDataString(sBody)
         End If
         If IsNothing.IsNt(NomeAttach) Then
         Else
-            sFullMail = sFullMail & "&Attachement=" & NomeAttach
+            sFullMail = sFullMail & "&Attachement=" & Uri.EscapeDataString(NomeAttach)
         End If
         ' il primo parametro dopo l'indirizzo va separato con "?"
         If Len(sFullMail) > Len("mailto:" & sTo) Then Mid(sFullMail, Len("mailto:" & sTo) + 1, 1) = "?"
         ' lancio il client di posta (di default):
-        Call ShellExecute(hWnd, "open", sFullMail, vbNullString, vbNullString, 2)
+        If ShellExecute(hWnd, "open", sFullMail, vbNullString, vbNullString, 2) > 32 Then SendEmail = True
 
         Exit Function
 

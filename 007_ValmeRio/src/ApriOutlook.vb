@@ -23,20 +23,21 @@ Module ApriOutlook
             strMailTo = strMailTo & "&bcc=" & sCcn
         End If
         If Not IsNt(sSubject) Then
-            strMailTo = strMailTo & "&subject=" & sSubject
+            strMailTo = strMailTo & "&subject=" & Uri.EscapeDataString(sSubject)
         End If
         ' Add an Alternative way to Send the attachement
         If IsNt(NomeAttach) = False Then
             sBody = sBody & vbCrLf & NomeAttach
         End If
         If IsNt(sBody) = False Then
-            strMailTo = strMailTo & "&body=" & sBody
+            strMailTo = strMailTo & "&body=" & Uri.EscapeDataString(sBody)
         End If
         If IsNt(NomeAttach) = False Then
-            strMailTo = strMailTo & "&Attachement=" & NomeAttach
+            strMailTo = strMailTo & "&Attachement=" & Uri.EscapeDataString(NomeAttach)
         End If
         'Open Mail
         lRet = ShellExecute(hWnd, "open", strMailTo, vbNullString, vbNullString, 2)
+        If lRet > 32 Then SendEmail = True
         Exit Function
 ErrorHandler:
         MsgBox(Err.Description)
