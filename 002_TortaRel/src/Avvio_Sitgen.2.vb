@@ -95,7 +95,7 @@ Partial Public Class Avvio_Sitgen
                 ' next line fail silently, leaving this 0 rather than the previous table's row.
                 PosDgv4 = 0
                 PosDgv4 = DataGrid4.CurrentRow.Index   'riposiziono 
-                Command04.CommandText = "SELECT T.Id, T.description, T.idconto, "" as NomeConto, T.idconto1," & " ""  as idgruppo, ""  as dettagli FROM bustetabellacontiutili order by T.Description"
+                Command04.CommandText = "SELECT T.Id, T.description, T.idconto,C.NomeConto, T.idconto1,gruppicoge.idgruppo, gruppicoge.dettagli FROM (bustetabellacontiutili AS T left join conti AS C  on T.idconto=C.idconto) left join gruppicoge on T.idconto1 = gruppicoge.idgruppo order by T.Description"
                 StringaExportDataGrid4 = Command04.CommandText
                 tipo_anagrafica.Clear()
                 tipo_anagrafica.Load(Command04.ExecuteReader)
@@ -124,7 +124,7 @@ Partial Public Class Avvio_Sitgen
                 PosStart4 = DataGrid4.FirstDisplayedScrollingRowIndex
                 PosDgv4 = 0
                 PosDgv4 = DataGrid4.CurrentRow.Index   'riposiziono 
-                Command04.CommandText = "SELECT T.Id, T.description, T.idconto, "" as NomeConto, T.idconto1," & " ""  as idgruppo, ""  as dettagli FROM tabellacontiutiliTransfersHQ order by T.Description"
+                Command04.CommandText = "SELECT T.Id, T.description, T.idconto,C.NomeConto, T.idconto1,gruppicoge.idgruppo, gruppicoge.dettagli FROM (tabellacontiutiliTransfersHQ AS T left join conti AS C  on T.idconto=C.idconto) left join gruppicoge on T.idconto1 = gruppicoge.idgruppo order by T.Description"
                 StringaExportDataGrid4 = Command04.CommandText
                 tipo_anagrafica.Clear()
                 tipo_anagrafica.Load(Command04.ExecuteReader)
@@ -153,7 +153,7 @@ Partial Public Class Avvio_Sitgen
                 PosStart4 = DataGrid4.FirstDisplayedScrollingRowIndex
                 PosDgv4 = 0
                 PosDgv4 = DataGrid4.CurrentRow.Index   'riposiziono 
-                Command04.CommandText = "SELECT T.Id, T.description, T.idconto, "" as NomeConto, T.idconto1," & " ""  as idgruppo, ""  as dettagli FROM tabellacontiutilicontributi order by T.Description"
+                Command04.CommandText = "SELECT T.Id, T.description, T.idconto,C.NomeConto, T.idconto1,gruppicoge.idgruppo, gruppicoge.dettagli FROM (tabellacontiutilicontributi AS T left join conti AS C  on T.idconto=C.idconto) left join gruppicoge on T.idconto1 = gruppicoge.idgruppo order by T.Description"
                 StringaExportDataGrid4 = Command04.CommandText
                 tipo_anagrafica.Clear()
                 tipo_anagrafica.Load(Command04.ExecuteReader)
@@ -184,7 +184,7 @@ Partial Public Class Avvio_Sitgen
                 PosStart4 = DataGrid4.FirstDisplayedScrollingRowIndex
                 PosDgv4 = 0
                 PosDgv4 = DataGrid4.CurrentRow.Index   'riposiziono 
-                Command04.CommandText = "SELECT T.Id, T.description, T.idconto, "" as NomeConto, T.idconto1," & " ""  as idgruppo, ""  as dettagli FROM tipoanagrafica order by T.Description"
+                Command04.CommandText = "SELECT T.IdTipoAnagrafica, T.TipoAnagrafe, T.idconto,C.NomeConto, T.idconto1,gruppicoge.idgruppo, gruppicoge.dettagli FROM (tipoanagrafica AS T left join conti AS C  on T.idconto=C.idconto) left join gruppicoge on T.idconto1 = gruppicoge.idgruppo order by T.IdTipoAnagrafica"
                 StringaExportDataGrid4 = Command04.CommandText
                 tipo_anagrafica.Clear()
                 tipo_anagrafica.Load(Command04.ExecuteReader)
@@ -256,7 +256,7 @@ Partial Public Class Avvio_Sitgen
                 DataGrid4.Refresh()
                 DataGrid4.ReadOnly = True
             Case 1
-                Label14.Text = "Tabella Gestione progetti"
+                Label14.Text = "Tabella Conti Trasf. Fondi"
                 Command18.Text = "Tabella Conti contributi"
                 OrigineDatiConti = 2
                 Controllo.Text = OrigineDatiConti
