@@ -7,6 +7,9 @@ Imports Microsoft.VisualBasic
 Partial Public Class Avvio_Sitgen
    Inherits System.Windows.Forms.Form
 
+   ' Id of the row last double-clicked in DataGrid2, used by Command8.
+   Private id_tabellacontiutili As Object
+
    Private Sub Command31_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command31.Click
       ' Only administrators may change the code lengths; anyone else gets a message and nothing is
       ' written.
@@ -176,11 +179,11 @@ Partial Public Class Avvio_Sitgen
 
 
    Private Sub Command8_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command8.Click
-        If IsNt(id_tabella) Then Exit Sub
+        If id_tabellacontiutili Is Nothing OrElse IsNt(id_tabellacontiutili) Then Exit Sub
         ' From here on, errors do not end the handler, so the button and cursor resets at the end
         ' are still reached.
         On Error Resume Next
-        If id_tabella <> 2 Then
+        If id_tabellacontiutili <> 2 Then
          ' Row 2 skips this check. For other rows whose description contains "econo" in any letter
          ' case, the save stops unless F_Economico accepts the selected account.
          If LCase(descrizione.Text) Like "*econo*" And Not F_Economico(C_tabellacontiutili) Then
@@ -191,12 +194,21 @@ Partial Public Class Avvio_Sitgen
       Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
       ' Disabled during the save so a second click cannot start another write.
       Command8.Enabled = False
-      rrcd1.Open("Select * from tabellacontiutili where id = " & id_tabella, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+      Err.Clear()
+      rrcd1.Open("Select * from tabellacontiutili where id = " & id_tabellacontiutili, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
       rrcd1.MoveFirst()
       rrcd1.Fields("idconto").Value = C_tabellacontiutili
       ' idconto1 is derived from the account just assigned, so the two values stay in step.
       rrcd1.Fields("idconto1").Value = Conto_Collegato(rrcd1.Fields("idconto").Value)
       rrcd1.Update()
+      If Err.Number <> 0 Then
+         MsgBox(Err.Description)
+         rrcd1.CancelUpdate()
+         Close_rrcd()
+         Command8.Enabled = True
+         Me.Cursor = System.Windows.Forms.Cursors.Default
+         Exit Sub
+      End If
       Close_rrcd()
 
       ' These are inner joins, so rows of TabellaContiUtili with no matching account or project do
@@ -228,6 +240,7 @@ Partial Public Class Avvio_Sitgen
    Private Sub DataGrid2_DoubleClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DataGrid2.DoubleClick
       If IsNt(DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells(0).Value) Then Exit Sub
       id_tabella = DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells(0).Value
+      id_tabellacontiutili = id_tabella
       On Error Resume Next
       Absolute_Position = DataGrid2.CurrentRow.Index
       Frame6.Enabled = True
@@ -246,8 +259,7 @@ Partial Public Class Avvio_Sitgen
    Private Sub DataGrid4_dblClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DataGrid4.DoubleClick
       If Not IsNt(DataGrid4.Rows(DataGrid4.CurrentRow.Index).Cells(0).Value) Then
          DCBitem2.Text = "Seleziona"
-         ' id_tabella is shared with DataGrid2, so whichever grid was double-clicked last decides
-         ' the id that Command8 uses.
+         ' id_tabella is shared with DataGrid2; Command8 uses its own copy of the DataGrid2 id.
          id_tabella = DataGrid4.Rows(DataGrid4.CurrentRow.Index).Cells(0).Value
          Frame2.Enabled = True
          tipoanagrafe.Text = DataGrid4.Rows(DataGrid4.CurrentRow.Index).Cells(1).Value
@@ -334,6 +346,7 @@ Partial Public Class Avvio_Sitgen
       If IsNt(C_Conto) Then Exit Sub
       ' The form stays disabled while the three updates run, so no other row or account can be
       ' picked midway.
+      On Error Resume Next
       Me.Enabled = False
       If Not IsNt(N_riga) Then
          sql = "update ivaTabellaContiUtili set idconto=" & C_Conto & " where id=" & N_riga
