@@ -264,6 +264,7 @@ errori:
         Dim Sorgente As BindingSource
 
         Apri_Cs()
+        On Error GoTo errori
 
 
         Command02 = cs.CreateCommand
@@ -326,6 +327,10 @@ errori:
 
         DataGrid2.Columns(8).HeaderText = "Piano dei conti"
         DataGrid2.Columns(8).Visible = False
+        Exit Sub
+errori:
+        MsgBox(Err.Description)
+        Resume Next
     End Sub
 
 
@@ -510,9 +515,9 @@ errori:
                 Exit Sub
             End If
 
-            ' If the row is missing, MoveFirst and Update fail silently, but the reset of the
-            ' selector and form below still runs.
-            On Error Resume Next
+            ' If the row is missing or cannot be saved, the error is shown, the recordset is
+            ' closed and the selector and form below are left as they are.
+            On Error GoTo errori
             rrcd1.Open("Select * from BusteTabellaContiUtili  where id = " & id_tabella, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             rrcd1.MoveFirst()
 
@@ -531,5 +536,13 @@ errori:
             Me.Cursor = System.Windows.Forms.Cursors.Default
 
         End If
+        Exit Sub
+errori:
+        MsgBox(Err.Description)
+        Resume chiudi
+chiudi:
+        On Error Resume Next
+        rrcd1.CancelUpdate()
+        Close_rrcd()
     End Sub
 End Class
