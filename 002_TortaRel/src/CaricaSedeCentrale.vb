@@ -36,7 +36,7 @@ Friend Class CaricaSedeCentrale
 			rrcd1.MoveFirst()
 		End If
 		
-		rrcd1.Fields("idsede").Value = C_Sede
+		rrcd1.Fields("idsede").Value = 1
 		rrcd1.Fields("città").Value = città.Text
 		rrcd1.Fields("Indirizzo").Value = Indirizzo.Text
 		rrcd1.Fields("StatoOProvincia").Value = StatoOProvincia.Text
@@ -92,6 +92,7 @@ Friend Class CaricaSedeCentrale
 			
 			C_Sede = C% 'IdSede
 			città.Text = rrcd.Fields("città").Value
+			Indirizzo.Text = rrcd.Fields("Indirizzo").Value
 			CAP.Text = rrcd.Fields("CAP").Value
 			TelefonoUfficio.Text = rrcd.Fields("TelefonoUfficio").Value
 			NumeroFax.Text = rrcd.Fields("NumeroFax").Value
