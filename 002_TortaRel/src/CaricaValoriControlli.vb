@@ -20,10 +20,11 @@ Module CaricaValoriControlli
         If IsNt(Grid.Rows.Count) Then Exit Function
 
         For TrovaColonnaNome = 0 To Grid.ColumnCount - 1
-            If Grid.Columns(TrovaColonnaNome).ToString = "spunta" Then
+            If Grid.Columns(TrovaColonnaNome).Name = Chiave Then
                 GoTo Uscita
             End If
         Next TrovaColonnaNome
+        TrovaColonnaNome = Nothing
 Uscita:
 
     End Function
@@ -591,18 +592,19 @@ fine:
         Exit Function
 CaricaValore:
         MsgBox(Err.Description)
-        Resume Next
+        Resume FineCaricaValore
+FineCaricaValore:
         Exit Function
     End Function
     Public Function CaricaValoreDBTemp(ByRef Sorgente As String, ByRef NomeCampo As String, ByRef Codice As String, ByRef Campo As Object, ByVal NomeDbT As String) As String
         CaricaValoreDBTemp = ""
         Dim cn0 As New ADODB.Connection
-        cn0.Open(ConnServer & "DATABase=" & NomeDbT)
         Err.Clear()
         If IsNt(Campo) Then Exit Function
         If IsNt(Sorgente) Then Exit Function
         If IsNt(NomeCampo) Then Exit Function
         If IsNt(Codice) Then Exit Function
+        cn0.Open(ConnServer & "DATABase=" & NomeDbT)
         Dim rs As New ADODB.Recordset
         Dim s As String = " select " & NomeCampo & " from " & Sorgente & " Where " & Codice & " = " & Campo
         With rs
@@ -620,7 +622,10 @@ CaricaValore:
         Exit Function
 CaricaValoreDBTemp:
         MsgBox(Err.Description)
-        Resume Next
+        Resume FineCaricaValoreDBTemp
+FineCaricaValoreDBTemp:
+        On Error Resume Next
+        cn0.Close()
         Exit Function
     End Function
     Public Function CaricaValoreZero(ByRef Sorgente As String, ByRef NomeCampo As String, ByRef Codice As String, ByRef Campo As Double) As String
@@ -674,7 +679,8 @@ CaricaValoreZero:
         Exit Function
 CaricaLikeValore:
         MsgBox(Err.Description)
-        Resume Next
+        Resume FineCaricaLikeValore
+FineCaricaLikeValore:
         Exit Function
     End Function
     Public Function F_MaxN(ByRef Sorgente As String, ByRef NomeCampo As String) As Integer
@@ -699,7 +705,7 @@ CaricaLikeValore:
         End With
         Exit Function
 F_MaxN:
-        Resume Next
+        Err.Raise(Err.Number, Err.Source, Err.Description)
         Exit Function
     End Function
     Public Function F_MaxAlfa(ByRef Sorgente As String, ByRef NomeCampo As String) As String

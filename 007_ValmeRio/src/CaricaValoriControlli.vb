@@ -21,10 +21,11 @@ Module CaricaValoriControlli
         Apici = Grid.ColumnCount - 1
         For J = 0 To Apici
 
-            If Grid.Columns(J).ToString = "spunta" Then
+            If Grid.Columns(J).Name = Chiave Then
                 Exit For
             End If
         Next J
+        If J > Apici Then J = 0
         TrovaColonnaNome = J
 
     End Function
@@ -822,13 +823,13 @@ Fine:
 Fine:
         MsgBox(Err.Description)
         SalvaInTxtComando(Stringa)
-        Resume Next
+        Resume Uscita
+Uscita:
     End Function
     Public Function CaricaValoreDBTemp(ByRef Sorgente As String, ByRef NomeCampo As String, ByRef Codice As String, ByRef Campo As Object, ByVal NomeDbT As String) As String
         CaricaValoreDBTemp = ""
         Dim CnDbTemp As New ADODB.Connection
 
-        CnDbTemp.Open(ConnServer & "DATABase=" & NomeDbT)
         Err.Clear()
         If IsNt(Campo) = True Then
             Exit Function
@@ -843,6 +844,7 @@ Fine:
         If IsNt(Codice) = True Then
             Exit Function
         End If
+        CnDbTemp.Open(ConnServer & "DATABase=" & NomeDbT)
         Dim Rs As New ADODB.Recordset
         Dim Stringa As String
 
@@ -864,7 +866,10 @@ Fine:
 
 Fine:
         MsgBox(Err.Description)
-        Resume Next
+        Resume Uscita
+Uscita:
+        On Error Resume Next
+        CnDbTemp.Close()
     End Function
     Public Function CaricaValoreZero(ByRef Sorgente As String, ByRef NomeCampo As String, ByRef Codice As String, ByRef Campo As Double) As String
         CaricaValoreZero = ""
@@ -935,7 +940,8 @@ Fine:
 
 Fine:
         MsgBox(Err.Description)
-        Resume Next
+        Resume Uscita
+Uscita:
     End Function
     Public Function CaricaLikeStr(ByRef Sorgente As String, ByRef NomeCampo As String, ByRef Codice As String, ByRef Campo As String) As String
         CaricaLikeStr = ""
@@ -972,7 +978,8 @@ Fine:
 
 Fine:
         MsgBox(Err.Description)
-        Resume Next
+        Resume Uscita
+Uscita:
     End Function
     Public Function F_MaxN(ByRef Sorgente As String, ByRef NomeCampo As String) As Integer
         F_MaxN = 0
@@ -1002,7 +1009,7 @@ Fine:
         Exit Function
 
 Fine:
-        Resume Next
+        Err.Raise(Err.Number, Err.Source, Err.Description)
     End Function
     Public Function F_MaxAlfa(ByRef Sorgente As String, ByRef NomeCampo As String) As String
         F_MaxAlfa = ""
