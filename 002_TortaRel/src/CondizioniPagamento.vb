@@ -12,6 +12,7 @@ Friend Class CondizioniPagamento
     Dim i As Integer
     Dim Absolute_Position As Double
     Dim ImportoConVirgola As String
+    Dim FontGriglia As New Font("Microsoft Sans Serif", 10.2, GraphicsUnit.Pixel)
     Const MaxChars As Integer = 32767
 
     Private statusStrip1 As StatusStrip = New StatusStrip()
@@ -236,6 +237,10 @@ Friend Class CondizioniPagamento
     ''' </summary>
     Private Sub Visualizza()
 
+        If Me.DataGrid1.CurrentRow Is Nothing Then
+            Exit Sub
+        End If
+
         ' This needs a current row, because it runs before On Error Resume Next. The index is kept
         ' so that ridimensiona can scroll back to it after a save.
         Absolute_Position = Me.DataGrid1.CurrentRow.Index
@@ -454,7 +459,7 @@ Friend Class CondizioniPagamento
 
         If Me.DataGrid1.DataSource IsNot Nothing Then
             For Each col As DataGridViewColumn In DataGrid1.Columns
-                col.DefaultCellStyle.Font = New Font("Microsoft Sans Serif", 10.2, GraphicsUnit.Pixel)
+                col.DefaultCellStyle.Font = FontGriglia
             Next
         End If
 
@@ -497,7 +502,7 @@ Friend Class CondizioniPagamento
         If IsNt(Absolute_Position) = False Then
             DataGrid1.FirstDisplayedScrollingRowIndex = CInt(Absolute_Position)
             ' Clears the row the grid selected on its own before selecting the stored one.
-            DataGrid1.Rows(DataGrid1.FirstDisplayedScrollingRowIndex).Selected = False
+            DataGrid1.ClearSelection()
             DataGrid1.Rows(CInt(Absolute_Position)).Selected = True
         End If
     End Sub
