@@ -190,7 +190,7 @@ Friend Class CondizioniPagamentoDecorrenza
 
         If IsNt(Descrizione.Text) = False Then
 
-            If IsNt(GiornoScadenza1.Text) = False Then
+            If IsNt(GiornoScadenza.Text) = False Then
                 Descrizione.Text = "Sc.il " + GiornoScadenza.Text
             End If
 
@@ -280,6 +280,8 @@ Friend Class CondizioniPagamentoDecorrenza
 			Exit Sub
 		End If
 
+		On Error GoTo ErrSalvataggio
+
 		If IsNt(C_Id) = False Then
 			TblInput = " SELECT * from CondizioniPagamentoDecorrenza"
 			TblInput = TblInput & " WHERE  iddecorrenza = " & C_Id
@@ -352,6 +354,16 @@ Friend Class CondizioniPagamentoDecorrenza
 		On Error Resume Next
          
         ridimensiona()
+        Exit Sub
+ErrSalvataggio:
+		Dim ErrSalvataggio1 As Exception = Err.GetException()
+		If rrcd1.State <> ObjectStateEnum.adStateClosed Then
+			If rrcd1.EditMode <> EditModeEnum.adEditNone Then
+				rrcd1.CancelUpdate()
+			End If
+			Close_rrcd()
+		End If
+		Throw ErrSalvataggio1
     End Sub
 	Private Sub Azzera()
 

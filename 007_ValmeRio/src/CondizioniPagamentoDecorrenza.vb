@@ -293,6 +293,8 @@ Friend Class CondizioniPagamentoDecorrenza
 			Exit Sub
 		End If
 
+		On Error GoTo ErrSalvataggio
+
 		' A loaded id reopens that row. If no row has that id any more, a new row is added
 		' instead.
 		If IsNt(C_Id) = False Then
@@ -374,7 +376,16 @@ Friend Class CondizioniPagamentoDecorrenza
 		On Error Resume Next
 		' se clicco sul nulla > non da errore
 		Ridimensiona()
-
+		Exit Sub
+ErrSalvataggio:
+		Dim ErrSalvataggio1 As Exception = Err.GetException()
+		If rrcd1.State <> ObjectStateEnum.adStateClosed Then
+			If rrcd1.EditMode <> EditModeEnum.adEditNone Then
+				rrcd1.CancelUpdate()
+			End If
+			Close_rrcd()
+		End If
+		Throw ErrSalvataggio1
 	End Sub
 
 	Private Sub Azzera()
