@@ -188,8 +188,8 @@ Module ControllaCodici
 		POSI = 0
 		Do 
 			POSI = POSI + 1
-			' All 11 characters must sort below "A" before the sum is computed.
-			If PIVAC(POSI) < "A" Then
+			' All 11 characters must be digits 0 to 9 before the sum is computed.
+			If PIVAC(POSI) >= "0" And PIVAC(POSI) <= "9" Then
 				If POSI >= 11 Then
 					TO1 = 0
 					POSI = 0
@@ -229,7 +229,7 @@ Module ControllaCodici
                     Exit Do
                 End If
             Else
-                flag = False
+                DIGIT = False
                 Exit Do
             End If
         Loop
