@@ -32,6 +32,8 @@ Module CreaCoGeAzienda
         ' sysdatabases view. No row means the database is not attached, whatever files are on
         ' disk.
         ApriDbSede.Stringa = ApriDbSede.ConnServer
+        If RcdSql.State <> ObjectStateEnum.adStateClosed Then RcdSql.Close()
+        If Cn_Db.State <> ObjectStateEnum.adStateClosed Then Cn_Db.Close()
         Cn_Db.Open(ApriDbSede.Stringa)
         RcdSql.Open("SELECT * FROM master.dbo.sysdatabases WHERE name = N'" & nomeDb & "' ", Cn_Db, CursorTypeEnum.adOpenKeyset, _
         LockTypeEnum.adLockPessimistic)
@@ -341,6 +343,8 @@ Module CreaCoGeAzienda
         sql = ApriDbSede.Leggi_ServerLocal()
         ApriDbSede.Stringa = ApriDbSede.ConnServerLocale
         Dim indirizzoDb As String
+        If RcdSql.State <> ObjectStateEnum.adStateClosed Then RcdSql.Close()
+        If Cn_Db.State <> ObjectStateEnum.adStateClosed Then Cn_Db.Close()
         Cn_Db.Open(ApriDbSede.Stringa)
         ' A read-only lock is enough, because only EOF is read from this recordset.
         RcdSql.Open("SELECT * FROM master.dbo.sysdatabases WHERE name = N'" & nomeDb & "' ", Cn_Db, CursorTypeEnum.adOpenKeyset, _
