@@ -17,8 +17,8 @@ Module CreaDataBaseTemp
         If IsNt(Nome_Db) = True Then Exit Function
         With rs3
             Dim Conne As String = "Driver=SQL Server;Server=" & Nome_Server & ";"
-            Conne = Conne & "ID utente=" & Nome_UID & ";"
-            Conne = Conne & "Password=" & Nome_PWD & ";"
+            Conne = Conne & "UID=" & Nome_UID & ";"
+            Conne = Conne & "PWD=" & Nome_PWD & ";"
             sql = "SELECT * FROM master.dbo.sysdatabases "
             sql = sql & vbCrLf & " where "
             ' Doubling single quotes keeps a name that contains a quote as a single string
@@ -48,6 +48,7 @@ Module CreaDataBaseTemp
         Dim cn3 As New ADODB.Connection
         Dim rs3 As New ADODB.Recordset
         IndirizzoDbSqlLocale = ""
+        Stringa = ""
         ' Errors resume at the next statement instead of reaching the caller.
         On Error GoTo errorecope
 
@@ -179,10 +180,9 @@ errorecope:
             cn_temp.Execute(sql)
 
         End If
-        ' The settings blocks test only the year strings. A level string such as "130" selects the
-        ' 2016 folder but applies none of these settings, so the new database keeps the options it
-        ' inherited from model.
-        If VerSqlTmp = "2016" Then
+        ' The settings blocks test both the year and the level strings, so a level string such as
+        ' "130" selects the 2016 folder and applies the 2016 settings.
+        If VerSqlTmp = "2016" Or VerSqlTmp = "130" Then
             ' The compatibility level cannot exceed the level of the server itself, so VerSqlTmp
             ' must match the real instance. For example, 160 is refused on a 2019 server, and with
             ' Resume Next that refusal goes unnoticed.
@@ -239,7 +239,7 @@ errorecope:
             cn_temp.Execute("IF NOT EXISTS (SELECT name FROM sys.filegroups WHERE is_default=1 AND name = N'PRIMARY') ALTER DATABASE [CogeDatiTemp] MODIFY FILEGROUP [PRIMARY] DEFAULT")
         End If
 
-        If VerSqlTmp = "2019" Then
+        If VerSqlTmp = "2019" Or VerSqlTmp = "150" Then
 
             ' This is the same list as the 2016 block, except for compatibility level 150,
             ' PARAMETERIZATION SIMPLE set twice, and no RECOVERY line.
@@ -284,7 +284,7 @@ errorecope:
             cn_temp.Execute("IF NOT EXISTS (SELECT name FROM sys.filegroups WHERE is_default=1 AND name = N'PRIMARY') ALTER DATABASE [CogeDatiTemp] MODIFY FILEGROUP [PRIMARY] DEFAULT")
         End If
 
-        If VerSqlTmp = "2022" Then
+        If VerSqlTmp = "2022" Or VerSqlTmp = "160" Then
 
             ' This is the same list as the 2019 block, except for compatibility level 160.
             cn_temp.Execute("ALTER DATABASE [CogeDatiTemp] SET COMPATIBILITY_LEVEL = 160")
@@ -362,7 +362,7 @@ errorecope:
             sql = vbCrLf & "ALTER DATABASE [CogeDatiAzienda] SET MULTI_USER"
             cn_temp.Execute(sql)
         End If
-        If VerSqlTmp = "2016" Then
+        If VerSqlTmp = "2016" Or VerSqlTmp = "130" Then
             cn_temp.Execute("ALTER DATABASE [CogeDatiAzienda] SET COMPATIBILITY_LEVEL = 130")
             cn_temp.Execute("ALTER DATABASE [CogeDatiAzienda] SET ANSI_NULL_DEFAULT OFF ")
             cn_temp.Execute("ALTER DATABASE [CogeDatiAzienda] SET ANSI_NULLS OFF ")
@@ -404,7 +404,7 @@ errorecope:
             cn_temp.Execute("IF NOT EXISTS (SELECT name FROM sys.filegroups WHERE is_default=1 AND name = N'PRIMARY') ALTER DATABASE [CogeDatiAzienda] MODIFY FILEGROUP [PRIMARY] DEFAULT")
         End If
 
-        If VerSqlTmp = "2019" Then
+        If VerSqlTmp = "2019" Or VerSqlTmp = "150" Then
 
             cn_temp.Execute("ALTER DATABASE [CogeDatiAzienda] SET COMPATIBILITY_LEVEL = 150")
             cn_temp.Execute("ALTER DATABASE [CogeDatiAzienda] SET ANSI_NULL_DEFAULT OFF ")
@@ -448,7 +448,7 @@ errorecope:
             cn_temp.Execute("IF NOT EXISTS (SELECT name FROM sys.filegroups WHERE is_default=1 AND name = N'PRIMARY') ALTER DATABASE [CogeDatiAzienda] MODIFY FILEGROUP [PRIMARY] DEFAULT")
         End If
 
-        If VerSqlTmp = "2022" Then
+        If VerSqlTmp = "2022" Or VerSqlTmp = "160" Then
 
             cn_temp.Execute("ALTER DATABASE [CogeDatiAzienda] SET COMPATIBILITY_LEVEL = 160")
             cn_temp.Execute("ALTER DATABASE [CogeDatiAzienda] SET ANSI_NULL_DEFAULT OFF ")
