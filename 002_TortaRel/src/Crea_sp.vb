@@ -123,11 +123,11 @@ L0:
         Ssql = Ssql & " update progetti set QuotaOng =0 where quotaong is null "
         Ssql = Ssql & " update progetti set QuotaTerzi =0 where QuotaTerzi is null "
         Ssql = Ssql & " update progetti set QuotaVal =0 where QuotaVal is null "
-        sql = "update BudgetsMae set  QuotaTerzi=0 where quotaterzi is NULL "
-        sql = "update BudgetsMae set  QuotaOng=0 where QuotaOng is NULL "
-        sql = "update BudgetsMae set  QuotaAltri=0 where QuotaAltri is NULL "
-        sql = "update BudgetsMae set  QuotaOngV=0 where QuotaOngV is NULL "
-        sql = "update BudgetsMae set  IdContatto=0 where IdContatto is NULL "
+        Ssql = Ssql & " update BudgetsMae set  QuotaTerzi=0 where quotaterzi is NULL "
+        Ssql = Ssql & " update BudgetsMae set  QuotaOng=0 where QuotaOng is NULL "
+        Ssql = Ssql & " update BudgetsMae set  QuotaAltri=0 where QuotaAltri is NULL "
+        Ssql = Ssql & " update BudgetsMae set  QuotaOngV=0 where QuotaOngV is NULL "
+        Ssql = Ssql & " update BudgetsMae set  IdContatto=0 where IdContatto is NULL "
         Ssql = Ssql & " End"
         ' This quote closes the N' literal opened above, so the procedure body must not contain an
         ' undoubled single quote. The End that follows closes the IF's BEGIN.
