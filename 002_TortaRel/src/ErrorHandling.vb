@@ -70,11 +70,11 @@ Module ErrorHandling
         ' separator found there becomes the decimal separator. With "." as thousands and "," as
         ' decimal, "12.50" becomes "12,50". Each check runs on the string left by the checks
         ' before it.
-        If Mid(Right(importo, 6), 1, 1) = ImpostazioniInternazionali.SeparatoreMigliaiaValuta Then importo = Mid(importo, 1, Len(importo) - 6) + ImpostazioniInternazionali.SeparatoreDecimaleValuta() + Right(importo, 5)
-        If Mid(Right(importo, 5), 1, 1) = ImpostazioniInternazionali.SeparatoreMigliaiaValuta Then importo = Mid(importo, 1, Len(importo) - 5) + ImpostazioniInternazionali.SeparatoreDecimaleValuta() + Right(importo, 4)
-        If Mid(Right(importo, 4), 1, 1) = ImpostazioniInternazionali.SeparatoreMigliaiaValuta Then importo = Mid(importo, 1, Len(importo) - 4) + ImpostazioniInternazionali.SeparatoreDecimaleValuta() + Right(importo, 3)
-        If Mid(Right(importo, 3), 1, 1) = ImpostazioniInternazionali.SeparatoreMigliaiaValuta Then importo = Mid(importo, 1, Len(importo) - 3) + ImpostazioniInternazionali.SeparatoreDecimaleValuta() + Right(importo, 2)
-        If Mid(Right(importo, 2), 1, 1) = ImpostazioniInternazionali.SeparatoreMigliaiaValuta Then importo = Mid(importo, 1, Len(importo) - 2) + ImpostazioniInternazionali.SeparatoreDecimaleValuta() + Right(importo, 1)
+        If Len(importo) >= 6 AndAlso Mid(Right(importo, 6), 1, 1) = ImpostazioniInternazionali.SeparatoreMigliaiaValuta Then importo = Mid(importo, 1, Len(importo) - 6) + ImpostazioniInternazionali.SeparatoreDecimaleValuta() + Right(importo, 5)
+        If Len(importo) >= 5 AndAlso Mid(Right(importo, 5), 1, 1) = ImpostazioniInternazionali.SeparatoreMigliaiaValuta Then importo = Mid(importo, 1, Len(importo) - 5) + ImpostazioniInternazionali.SeparatoreDecimaleValuta() + Right(importo, 4)
+        If Len(importo) >= 4 AndAlso Mid(Right(importo, 4), 1, 1) = ImpostazioniInternazionali.SeparatoreMigliaiaValuta Then importo = Mid(importo, 1, Len(importo) - 4) + ImpostazioniInternazionali.SeparatoreDecimaleValuta() + Right(importo, 3)
+        If Len(importo) >= 3 AndAlso Mid(Right(importo, 3), 1, 1) = ImpostazioniInternazionali.SeparatoreMigliaiaValuta Then importo = Mid(importo, 1, Len(importo) - 3) + ImpostazioniInternazionali.SeparatoreDecimaleValuta() + Right(importo, 2)
+        If Len(importo) >= 2 AndAlso Mid(Right(importo, 2), 1, 1) = ImpostazioniInternazionali.SeparatoreMigliaiaValuta Then importo = Mid(importo, 1, Len(importo) - 2) + ImpostazioniInternazionali.SeparatoreDecimaleValuta() + Right(importo, 1)
 
     End Sub
     Public Sub ControllaVirgolaSei(ByRef importo As String)
@@ -88,12 +88,12 @@ Module ErrorHandling
         If Left(importo, 1) = Separatoredecimale Then importo = "0" + importo
         ' Same rule as ControllaVirgola, but it starts one position further left, so up to six
         ' characters may follow the converted separator.
-        If Mid(Right(importo, 7), 1, 1) = ImpostazioniInternazionali.SeparatoreMigliaiaValuta Then importo = Mid(importo, 1, Len(importo) - 7) + ImpostazioniInternazionali.SeparatoreDecimaleValuta() + Right(importo, 6)
-        If Mid(Right(importo, 6), 1, 1) = ImpostazioniInternazionali.SeparatoreMigliaiaValuta Then importo = Mid(importo, 1, Len(importo) - 6) + ImpostazioniInternazionali.SeparatoreDecimaleValuta() + Right(importo, 5)
-        If Mid(Right(importo, 5), 1, 1) = ImpostazioniInternazionali.SeparatoreMigliaiaValuta Then importo = Mid(importo, 1, Len(importo) - 5) + ImpostazioniInternazionali.SeparatoreDecimaleValuta() + Right(importo, 4)
-        If Mid(Right(importo, 4), 1, 1) = ImpostazioniInternazionali.SeparatoreMigliaiaValuta Then importo = Mid(importo, 1, Len(importo) - 4) + ImpostazioniInternazionali.SeparatoreDecimaleValuta() + Right(importo, 3)
-        If Mid(Right(importo, 3), 1, 1) = ImpostazioniInternazionali.SeparatoreMigliaiaValuta Then importo = Mid(importo, 1, Len(importo) - 3) + ImpostazioniInternazionali.SeparatoreDecimaleValuta() + Right(importo, 2)
-        If Mid(Right(importo, 2), 1, 1) = ImpostazioniInternazionali.SeparatoreMigliaiaValuta Then importo = Mid(importo, 1, Len(importo) - 2) + ImpostazioniInternazionali.SeparatoreDecimaleValuta() + Right(importo, 1)
+        If Len(importo) >= 7 AndAlso Mid(Right(importo, 7), 1, 1) = ImpostazioniInternazionali.SeparatoreMigliaiaValuta Then importo = Mid(importo, 1, Len(importo) - 7) + ImpostazioniInternazionali.SeparatoreDecimaleValuta() + Right(importo, 6)
+        If Len(importo) >= 6 AndAlso Mid(Right(importo, 6), 1, 1) = ImpostazioniInternazionali.SeparatoreMigliaiaValuta Then importo = Mid(importo, 1, Len(importo) - 6) + ImpostazioniInternazionali.SeparatoreDecimaleValuta() + Right(importo, 5)
+        If Len(importo) >= 5 AndAlso Mid(Right(importo, 5), 1, 1) = ImpostazioniInternazionali.SeparatoreMigliaiaValuta Then importo = Mid(importo, 1, Len(importo) - 5) + ImpostazioniInternazionali.SeparatoreDecimaleValuta() + Right(importo, 4)
+        If Len(importo) >= 4 AndAlso Mid(Right(importo, 4), 1, 1) = ImpostazioniInternazionali.SeparatoreMigliaiaValuta Then importo = Mid(importo, 1, Len(importo) - 4) + ImpostazioniInternazionali.SeparatoreDecimaleValuta() + Right(importo, 3)
+        If Len(importo) >= 3 AndAlso Mid(Right(importo, 3), 1, 1) = ImpostazioniInternazionali.SeparatoreMigliaiaValuta Then importo = Mid(importo, 1, Len(importo) - 3) + ImpostazioniInternazionali.SeparatoreDecimaleValuta() + Right(importo, 2)
+        If Len(importo) >= 2 AndAlso Mid(Right(importo, 2), 1, 1) = ImpostazioniInternazionali.SeparatoreMigliaiaValuta Then importo = Mid(importo, 1, Len(importo) - 2) + ImpostazioniInternazionali.SeparatoreDecimaleValuta() + Right(importo, 1)
 
 
     End Sub
@@ -305,9 +305,9 @@ L0:     Err.Clear()
                 MsgBox(S_InfoFatturaNr() & Nr_Contatore)
             End If
             rrcd30.Update()
-            rrcd30.Close()
 
         End If
+        rrcd30.Close()
 
 ' Reached by falling through with Err.Number 0, which leaves every counter as saved.
 Errori:
