@@ -220,7 +220,7 @@ Module Funzione_Iva
             ' The inner join drops contacts whose idstato has no match in stati, so such a contact
             ' gives "" just like a missing one.
             .Open("select descstato from contatti inner join stati on stati.idstato=contatti.idstato where idcontatto = " & idContatto, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
-            If .EOF = False Then desc = .Fields("DescStato").Value
+            If .EOF = False AndAlso IsNt(.Fields("DescStato").Value) = False Then desc = .Fields("DescStato").Value
 
             .Close()
         End With
@@ -326,7 +326,7 @@ Module Funzione_Iva
 
                 Else
                     ' Falls back to the company name when no account holder is stored.
-                    desc = .Fields("nomesocietà").Value
+                    If IsNt(.Fields("nomesocietà").Value) = False Then desc = .Fields("nomesocietà").Value
                 End If
             End If
 
@@ -398,7 +398,7 @@ Module Funzione_Iva
         With rcdIva2
             .Open("select * from tabellacontiutilifatture where id=7", cn, ADODB.CursorTypeEnum.adOpenDynamic, ADODB.LockTypeEnum.adLockReadOnly)
 
-            valore = .Fields("idconto").Value
+            If IsNt(.Fields("idconto").Value) = False Then valore = .Fields("idconto").Value
             .Close()
 
         End With
