@@ -21,6 +21,7 @@ Module GestioneTxt
         Rs.Close()
 
         Rs = Nothing
+        cn.Close()
 
         If IsNothing.IsNt(InStr(1, c_Nome_Percorso, "\")) = False Then
             N = InStr(1, c_Nome_Percorso, "\")
@@ -39,15 +40,20 @@ Module GestioneTxt
         On Error Resume Next
         ' Errors are swallowed; callers get no sign that the write failed.
         On Error GoTo Errore:
+        Dim Aperto As Boolean = False
         If Dir(Percorso, vbNormal) <> "" Then
             Kill(Percorso)
         End If
         objStreamWriter = New StreamWriter(Percorso)
+        Aperto = True
         objStreamWriter.WriteLine(Riga)
         objStreamWriter.Close()
         Exit Sub
 Errore:
+        Resume Fine
+Fine:
         On Error Resume Next
+        If Aperto Then objStreamWriter.Close()
     End Sub
     Public Function LetturaTesto(ByRef Percorso As String) As String
         Dim Riga As String
