@@ -104,7 +104,7 @@ Module GestisciExcel
     End Sub
 
     ''' <summary>
-    ''' If no Excel was running before GetExcel, the first Excel process found is killed. Otherwise
+    ''' If no Excel was running before GetExcel, the process with the remembered Id is killed. Otherwise
     ''' only the remembered Id is killed, so the user's other instances stay open.
     ''' </summary>
     Private Sub ExcelProcessKill()
@@ -112,7 +112,9 @@ Module GestisciExcel
         If XlsIsRunning = False Then
             Dim MyXlProcesses() As Process
             MyXlProcesses = System.Diagnostics.Process.GetProcessesByName("Excel")
-            MyXlProcesses(0).Kill()
+            For Each p As Process In MyXlProcesses
+                If p.Id = MyXlProcessesId Then p.Kill()
+            Next
             GoTo ProcessKilled
         End If
 
@@ -323,6 +325,7 @@ ErroreEseguiSql:
 
 ErroreEseguiSql:
         MsgBox(Err.Description) : SalvaInTxtComando(TestoQuery)
+        If RS.State = ADODB.ObjectStateEnum.adStateClosed Then Exit Sub
         Resume Next
 
 
@@ -369,9 +372,10 @@ NoExcel:
 
         On Error Resume Next
         Err.Clear()
-        MyXl = CreateObject("Excel.Sheet")
+        xlBook = CreateObject("Excel.Sheet")
 
-        MyXl = MyXl.Worksheets(1)
+        xlSheet = xlBook.Worksheets(1)
+        MyXl = xlBook.Application
 
         MyXl.Application.Visible = True
         MyXl.Parent.Windows(1).Visible = True
@@ -615,7 +619,7 @@ ErrCloseExcel:
                     If MsgBox("The current region is already a named as '" & nameCurrent.NameLocal & "'." & vbCrLf & " and the range '" & strNewName & _
                                   "' already exists elsewhere in this workbook. Do you want to delete the existing named range definition " & _
                                   " and redefine it as '" & strNewName & "'?", vbYesNo, "Redefine existing range name?") = vbYes Then
-                        xlBook.ActiveWorkbook.Names(nameCurrent.NameLocal).Delete()
+                        MyXl.ActiveWorkbook.Names(nameCurrent.NameLocal).Delete()
                         rgnCurrent.Name = strNewName
                         NameCurrentRegion = True
                         Exit Function
@@ -632,7 +636,7 @@ ErrCloseExcel:
             rgnCurrent.Address, vbYesNo, "Redefine Range '" & strNewName & "'?") = vbNo Then
                 NameCurrentRegion = False : Exit Function
             Else
-                xlBook.ActiveWorkbook.Names(strNewName).Delete()
+                MyXl.ActiveWorkbook.Names(strNewName).Delete()
             End If
         End If
 
@@ -689,6 +693,7 @@ UnableToName:
     Function SaveBookAs(ByRef strFileName As String) As Boolean
 
         MyXl.ActiveWorkbook.SaveCopyAs(strFileName)
+        Return True
 
     End Function
 
@@ -758,7 +763,7 @@ ErrOpenBook:
 
     ''' <summary>
     ''' Passing "False" as strBookName creates the workbook, closes it at once and returns Nothing.
-    ''' SheetsInNewWorkbook is left at intNumSheets.
+    ''' SheetsInNewWorkbook is restored to its previous value.
     ''' </summary>
     Function CreateNewWorkbook(Optional ByRef strBookName As String = "", Optional ByRef intNumSheets As Short = 3) As Excel.Workbook
         On Error Resume Next
@@ -775,8 +780,9 @@ ErrOpenBook:
 
         If strBookName <> "False" Then
             CreateNewWorkbook = wkbNew
-            MyXl.Application.SheetsInNewWorkbook = intNumSheets
+            MyXl.Application.SheetsInNewWorkbook = intCurrentSheets
         Else
+            MyXl.Application.SheetsInNewWorkbook = intCurrentSheets
             wkbNew.Close(False)
             wkbNew = Nothing
         End If
