@@ -135,10 +135,11 @@ L0:
         With myRange.Find
             'Search for text.
 
-            .Execute(FindText:=Testo)
             ' Execute on a Range narrows the range to the first match. When nothing is found the
-            ' range keeps the whole content, and that is what gets selected.
-            myRange.Select()
+            ' selection is left where it was.
+            If .Execute(FindText:=Testo) Then
+                myRange.Select()
+            End If
         End With
     End Sub
     Public Sub WDFindReplaceText(ByVal Testo As String, ByVal NewTesto As String)
@@ -151,11 +152,11 @@ L0:
         With myRange.Find
             'Search for text.
 
-            .Execute(FindText:=Testo)
-            myRange.Select()
-            ' Only the first occurrence is replaced. The text must be present, otherwise the whole
-            ' content is overwritten.
-            myRange.Text = NewTesto
+            If .Execute(FindText:=Testo) Then
+                myRange.Select()
+                ' Only the first occurrence is replaced. Nothing changes when the text is not found.
+                myRange.Text = NewTesto
+            End If
 
         End With
     End Sub
@@ -169,13 +170,13 @@ L0:
         With myRange.Find
             'Search for text.
 
-            .Execute(FindText:=Testo)
-            ' The search text must be present. A failed search leaves the whole content in the
-            ' range, and all of it is deleted.
-            myRange.Select()
+            ' Only a found match is deleted. A failed search deletes nothing.
+            If .Execute(FindText:=Testo) Then
+                myRange.Select()
 
-            'Delete range contents.
-            myRange.Delete()
+                'Delete range contents.
+                myRange.Delete()
+            End If
         End With
     End Sub
     Public Sub WDVaiAllaFine()
@@ -348,9 +349,8 @@ L0:
 
 
             End With
-            ' The template must contain the <Indirizzo> placeholder. If it is missing, the search
-            ' range stays on the whole content and the following typing starts from that
-            ' selection.
+            ' The template must contain the <Indirizzo> placeholder. If it is missing, the
+            ' selection is left where it was and the following typing starts there.
             WDFindText("<Indirizzo>")
             ' Each address line is preceded by the same run of spaces, which pushes the block to
             ' the right. Change all of them together to keep the lines aligned.
@@ -779,9 +779,9 @@ L0:
 
         On Error Resume Next
 
-        ' Replace is case-sensitive here: "Lettera.Docx" becomes "Lettera" and gets ".Docx" back,
-        ' but "Lettera.docx" is offered as "Lettera.docx.Docx".
-        NomeFile = Replace(NomeFile, ".Docx", "")
+        ' Replace ignores case here: "Lettera.Docx" and "Lettera.docx" both become "Lettera"
+        ' and get ".Docx" back.
+        NomeFile = Replace(NomeFile, ".Docx", "", Compare:=CompareMethod.Text)
         CommonDialog1.FileName = NomeFile & ".Docx"
 
         CommonDialog1.Filter = "Doc files(*.Docx)|*.Docx|Doc files(*.Doc)|*.Doc|tutti i files(*.*)|*.*"
