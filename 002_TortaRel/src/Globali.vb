@@ -189,6 +189,7 @@ Module Globali
         Dim lfClipPrecision As Byte
         Dim lfQuality As Byte
         Dim lfPitchAndFamily As Byte
+        <MarshalAs(UnmanagedType.ByValTStr, SizeConst:=LF_FACESIZE)> Dim lfFaceName As String
     End Structure
 
     Public Structure LVCOLUMN
