@@ -48,15 +48,17 @@ Friend Class I_Iva_sezionali
 		' SE TUTTO procede bene LO CREIAMO ORA
 		'------------------------------------------------------------------------
 		rrcd1.Open("select * from IvaSezionale where idautonumber = " & Id_Sezionale, cn, 1, 2)
+		Dim NuovoRecord As Boolean = rrcd1.EOF
 		' When Id_Sezionale matches an existing IdAutonumber, that row is overwritten rather than
-		' added. Editing a register therefore also zeroes its counters, pages and monthly totals
-		' below.
+		' added. Editing a register keeps its dates, counters, pages and monthly totals; they are
+		' set only for a new row.
 		If rrcd1.EOF Then
 			rrcd1.AddNew()
 		End If
 		With rrcd1
 			.Fields("id").Value = NSezionale.Text
 			.Fields("idsede").Value = 1
+			If NuovoRecord Then
 			.Fields("UltimaDataAcquisti").Value = UltimaDataAcquisti
 			.Fields("UltimaDatavendite").Value = UltimaDataVendite
 			.Fields("UltimaDataAcquistir").Value = UltimaDataAcquistiR
@@ -83,6 +85,7 @@ Friend Class I_Iva_sezionali
 			.Fields("importodefinitivoAnno").Value = 0
 			.Fields("UltimaPaginaAcquisti").Value = 0
 			.Fields("UltimaPaginaVendite").Value = 0
+			End If
 			.Fields("descrizione").Value = Trim(Descrizione.Text)
 			' From here to the end of the procedure errors are skipped, including any raised by
 			' Update, and no message is shown.
@@ -129,7 +132,7 @@ Friend Class I_Iva_sezionali
 			Exit Sub
 		End If
 		If MsgBox("Azzero i contatori del Sezionale " & Id_Sezionale & vbCrLf & "Sei sicuro", MsgBoxStyle.YesNo) = MsgBoxResult.No Then Exit Sub
-		TblInput = " select * from ivasezionale where id = " & Id_Sezionale
+		TblInput = " select * from ivasezionale where idautonumber = " & Id_Sezionale
 		rrcd0.Open(TblInput, cn, 1, 2)
 		If rrcd0.EOF = False Then
 			rrcd0.MoveFirst()
@@ -155,7 +158,7 @@ Friend Class I_Iva_sezionali
 			Exit Sub
 		End If
 		If MsgBox("Azzero i contatori del Sezionale " & Id_Sezionale & vbCrLf & "Sei sicuro", MsgBoxStyle.YesNo) = MsgBoxResult.No Then Exit Sub
-		TblInput = " select * from ivasezionale where id = " & Id_Sezionale
+		TblInput = " select * from ivasezionale where idautonumber = " & Id_Sezionale
 		rrcd0.Open(TblInput, cn, 1, 2)
 		If rrcd0.EOF = False Then
 			rrcd0.MoveFirst()
@@ -268,6 +271,7 @@ Friend Class I_Iva_sezionali
 	''' </summary>
 	Private Sub DataGrid1_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DataGrid1.Click
 
+		If DataGrid1.CurrentRow Is Nothing Then Exit Sub
 		If IsNt(DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("IdAutonumber").Value) = False Then
 			Id_Sezionale = (DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("IdAutonumber").Value)
 			If IsNt(DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("descrizione").Value) = False Then Descrizione.Text = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("descrizione").Value
