@@ -14,8 +14,8 @@ Module identificasede
 103:
         rcSede.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 104:
-        ' Only an empty Sede table reaches the warnings below; otherwise just the first row is
-        ' read.
+        ' Only an empty Sede table or a null site id in the first row reaches the warnings
+        ' below; otherwise just the first row is read.
         If rcSede.EOF = True Then
 
         Else
@@ -32,7 +32,7 @@ Module identificasede
             rcSede.Close()
             rcSede = Nothing
 109:
-            If IsNt(Id_sedeglobale) = True Then GoTo 101
+            If IsNt(Id_sedeglobale) = True Then GoTo 112
 110:
             IdSedeGlobal = descrizione
             Exit Function

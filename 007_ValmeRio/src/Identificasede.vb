@@ -26,11 +26,12 @@ Istruzione80:
             RsSede.Close()
             RsSede = Nothing
 
-            ' If IsNt flags the id just read, the whole read restarts from the query.
-            If IsNt(Id_SedeGlobale) Then GoTo Istruzione80
+            ' If IsNt flags the id just read, the site is reported missing.
+            If IsNt(Id_SedeGlobale) Then GoTo MancaSede
             Return IdSedeGlobal
         End If
         MsgBox(Err.Description)
+MancaSede:
         MsgBox(S_MancaSede, vbExclamation)
 
 
