@@ -828,10 +828,10 @@ Errore:
                         ' closed and the loop ends.
                         On Error GoTo Uscita
                         .MoveNext()
+                    Else
                         bIdProgetto = .Fields("idprogetto").Value
+                        .MoveNext()
                     End If
-                    bIdProgetto = .Fields("idprogetto").Value
-                    .MoveNext()
                 Loop
             End If
 Uscita:
@@ -1019,10 +1019,10 @@ Uscita:
                         If .EOF Then Exit Do
                         On Error GoTo Uscita
                         .MoveNext()
+                    Else
                         bIdProgetto = .Fields("idprogetto").Value
+                        .MoveNext()
                     End If
-                    bIdProgetto = .Fields("idprogetto").Value
-                    .MoveNext()
                 Loop
             End If
 Uscita:

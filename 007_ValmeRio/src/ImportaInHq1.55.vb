@@ -37,15 +37,14 @@ Partial Module ImportaInHq1
                         ' Deletes only the current row (adAffectCurrent).
                         .Delete(1)
                         If .EOF Then Exit Do
-                        ' After MoveNext at the end of the recordset, reading the field raises an
-                        ' error. The jump to L0 still closes the recordset.
+                        ' From here, an error while moving jumps to L0, which still closes the
+                        ' recordset.
                         On Error GoTo L0
                         .MoveNext()
+                    Else
                         xIdProg = .Fields("idprogetto").Value
-
+                        .MoveNext()
                     End If
-                    xIdProg = .Fields("idprogetto").Value
-                    .MoveNext()
                 Loop
             End If
 L0:

@@ -40,9 +40,9 @@ Partial Module ModUpdateDb
                         ' recordset is still closed.
                         On Error GoTo L0
                         Call .MoveNext()
-                        prec = .Fields("idprogetto").Value
+                    Else
+                        prec = .Fields("idprogetto").Value : Call .MoveNext()
                     End If
-                    prec = .Fields("idprogetto").Value : Call .MoveNext()
                 Loop
             End If
 L0:
