@@ -711,7 +711,8 @@ Partial Module ModuleTraduzioni
 
             Case "FR"
 
-                S_Don_Canc_NotAllowed = "Le code choisi est pas un donneur et que vous voulez éliminer les bailleurs de fonds. VbCrLf et Opération non autorisée !!!!  "
+                S_Don_Canc_NotAllowed = "Le code choisi est pas un donneur et que vous voulez éliminer les bailleurs de fonds. " & vbCrLf & _
+                    "Opération non autorisée !!!!  "
 
             Case Else
 

@@ -135,7 +135,8 @@ Partial Module ModuleTraduzioni
                 Return "O código escolhido não é um doador e você quer eliminar o doADODB.  " & vbCrLf _
                     & "Operação não permitida !!!! "
             Case "FR"
-                Return "Le code choisi est pas un donneur et que vous voulez éliminer les bailleurs de fonds. VbCrLf et Opération non autorisée !!!!  "
+                Return "Le code choisi est pas un donneur et que vous voulez éliminer les bailleurs de fonds. " & vbCrLf _
+                    & "Opération non autorisée !!!!  "
             Case Else
                 Return "Il codice scelto non è di un donatore e si vogliono eliminare dei donatori. " & vbCrLf _
                     & "Operazione non consentita!!!! "
