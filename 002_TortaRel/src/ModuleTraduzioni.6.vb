@@ -14,11 +14,11 @@ Partial Module ModuleTraduzioni
             Case "EN"
                 Return ("Ahould I Print ?")
             Case "ES"
-                Return ("Vuoi stampare?")
+                Return ("¿Desea imprimir? ")
             Case "PO"
-                Return ("Vuoi stampare? ")
+                Return ("Deseja imprimir? ")
             Case "FR"
-                Return ("Vuoi stampare? ")
+                Return ("Voulez-vous imprimer? ")
             ' Case Else also catches Nothing, because Select Case compares a Nothing string as an
             ' empty string rather than raising. Each function in this module therefore always
             ' returns a non-empty string.
@@ -242,9 +242,9 @@ Partial Module ModuleTraduzioni
             Case "ES"
                 Return ("Falta valore")
             Case "PO"
-                Return ("Manca Campo bbligatorio ")
+                Return ("Falta campo obrigatório ")
             Case "FR"
-                Return ("Campo Obbligatorio ")
+                Return ("Champ obligatoire manquant ")
             Case Else
                 Return ("Manca Campo bbligatorio  ")
         End Select

@@ -361,11 +361,11 @@ Partial Module ModuleTraduzioni
             Case "EN"
                 Return "Ahould I Print ?"
             Case "ES"
-                Return "Vuoi stampare?"
+                Return "¿Desea imprimir? "
             Case "PO"
-                Return "Vuoi stampare? "
+                Return "Deseja imprimir? "
             Case "FR"
-                Return "Vuoi stampare? "
+                Return "Voulez-vous imprimer? "
             Case Else
                 Return "Vuoi stampare?"
 

@@ -16,9 +16,9 @@ Partial Module ModuleTraduzioni
             Case "ES"
                 Return "Falta valore"
             Case "PO"
-                Return "Manca Campo obbligatorio "
+                Return "Falta campo obrigatório "
             Case "FR"
-                Return "Campo Obbligatorio "
+                Return "Champ obligatoire manquant "
             ' Reached for Italian, for unknown codes and for an unset Id_LinguaClient. An
             ' uninitialised String compares equal to "" here rather than failing.
             Case Else
