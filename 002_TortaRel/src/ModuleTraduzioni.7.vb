@@ -206,7 +206,7 @@ Partial Module ModuleTraduzioni
             Case "ES"
                 S_WarnAccDebitsToNgo = "Inserte Cuenta de Egresos del Proyecto para ONG y nota el valor en los cuadros Sitgen "
             Case "PO"
-                S_WarnAccDebitsToNgo = "Insira Conta para ONGs créditos de projectos e memo o valor nas Tabelas Sitgen "
+                S_WarnAccDebitsToNgo = "Insira Conta para Débitos de Projetos para ONG e memo o valor nas Tabelas Sitgen "
             Case "FR"
                 S_WarnAccDebitsToNgo = "Insérez compte pour les débits de projet pour les ONG et le mémo de la valeur dans les tableaux Sitgen "
             Case Else
@@ -221,6 +221,12 @@ Partial Module ModuleTraduzioni
         Select Case Id_LinguaClient
             Case "EN"
                 S_WarnAccCompensazioni = "Insert Account for Compensation between Projects, enter the value in Sitgen Tables "
+            Case "ES"
+                S_WarnAccCompensazioni = "Inserte cuenta para compensación entre proyectos, introduzca el valor en los cuadros Sitgen "
+            Case "PO"
+                S_WarnAccCompensazioni = "Insira conta para compensação entre projetos, digite o valor nas Tabelas Sitgen "
+            Case "FR"
+                S_WarnAccCompensazioni = "Insérez compte pour la compensation entre projets, entrez la valeur dans les tableaux Sitgen "
             Case Else
                 S_WarnAccCompensazioni = "Non è stato caricato il conto delle compensazioni tra progetti , utilizzare la Sitgen!!! "
         End Select
@@ -238,7 +244,7 @@ Partial Module ModuleTraduzioni
             Case "PO"
                 S_QInserisciModPag = "Digite condições de pagamento "
             Case "FR"
-                S_QInserisciModPag = "Digite condições de pagamento "
+                S_QInserisciModPag = "Entrez les conditions de paiement "
             Case Else
                 S_QInserisciModPag = "Inserisci le modalità di pagameto "
         End Select

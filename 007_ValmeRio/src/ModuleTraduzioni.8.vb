@@ -94,7 +94,7 @@ Errore:
             Case "ES"
                 Return "Inserte Cuenta de Egresos del Proyecto para ONG y nota el valor en los cuadros Sitgen "
             Case "PO"
-                Return "Insira Conta para ONGs créditos de projectos e memo o valor nas Tabelas Sitgen "
+                Return "Insira Conta para Débitos de Projetos para ONG e memo o valor nas Tabelas Sitgen "
             Case "FR"
                 Return "Insérez compte pour les débits de projet pour les ONG et le mémo de la valeur dans les tableaux Sitgen "
             Case Else
@@ -120,11 +120,15 @@ Errore:
         ' Control therefore runs past End Select into Errore, and Exit Function there is the
         ' normal way out, returning whatever was assigned last.
         S_WarnAccCompensazioni = "Non è stato caricato il conto delle compensazioni tra progetti , utilizzare la Sitgen!!! "
-        ' Only English has its own text here. "ES", "PO" and "FR" land in Case Else and get the
-        ' Italian warning.
         Select Case Id_LinguaClient
             Case "EN"
                 S_WarnAccCompensazioni = "Insert Account for Compensation between Projects, enter the value in Sitgen Tables "
+            Case "ES"
+                S_WarnAccCompensazioni = "Inserte cuenta para compensación entre proyectos, introduzca el valor en los cuadros Sitgen "
+            Case "PO"
+                S_WarnAccCompensazioni = "Insira conta para compensação entre projetos, digite o valor nas Tabelas Sitgen "
+            Case "FR"
+                S_WarnAccCompensazioni = "Insérez compte pour la compensation entre projets, entrez la valeur dans les tableaux Sitgen "
             Case Else
                 S_WarnAccCompensazioni = "Non è stato caricato il conto delle compensazioni tra progetti , utilizzare la Sitgen!!! "
         End Select
