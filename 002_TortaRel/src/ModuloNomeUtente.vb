@@ -16,7 +16,8 @@ Module ModuloNomeUtente
         WNetGetUserA("", NomeUs, 255)
         ' Keeps the text before the first null character, which ends the name the API wrote into
         ' the buffer.
-        NomeUtente = Left(NomeUs, InStr(NomeUs, vbNullChar) - 1)
+        Dim PosNull As Integer = InStr(NomeUs, vbNullChar)
+        If PosNull > 0 Then NomeUtente = Left(NomeUs, PosNull - 1) Else NomeUtente = ""
 
 
     End Function

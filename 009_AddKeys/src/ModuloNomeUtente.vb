@@ -38,7 +38,8 @@ Module ModuloNomeUtente
         WNetGetUserA("", sBuffer, lBuffLen)
         ' An empty device name asks for the current user; the name ends at the first null
         ' character.
-        NomeUtente = Left(sBuffer, InStr(sBuffer, vbNullChar) - 1)
+        Dim PosNull As Integer = InStr(sBuffer, vbNullChar)
+        If PosNull > 0 Then NomeUtente = Left(sBuffer, PosNull - 1) Else NomeUtente = ""
 
         Exit Function
 
