@@ -19,7 +19,7 @@ Module RicercaFiles
         On Error GoTo errori
         CD.ShowDialog()
         Filename = CD.FileName
-        FileClose(File1)
+        If File1 <> 0 Then FileClose(File1)
         LoadMdfControl = True
         Exit Function
 errori:

@@ -25,7 +25,7 @@ Open_File:
         CD.ShowDialog()
         Filename = CD.FileName
 
-        FileClose(Freefile1)
+        If Freefile1 <> 0 Then FileClose(Freefile1)
         LoadMdfControl = True
         Exit Function
 err_Open:
