@@ -57,7 +57,12 @@ Friend Class TabelleBustePaga
             .Fields("IdCIrapE").Value = 0
             .Fields("IdGIrapE").Value = 0
             .Fields("IdIrapP").Value = 0
+            Err.Clear()
             .Update()
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description, MsgBoxStyle.Critical)
+                .CancelUpdate()
+            End If
             .Close()
         End With
     End Sub
@@ -249,7 +254,7 @@ Friend Class TabelleBustePaga
         CaricaCB(DcCombo3, sql, "Nomeconto", "idconto")
         CaricaCB(DcCombo4, sql, "Nomeconto", "idconto")
         CaricaCB(DcCombo8, sql, "Nomeconto", "idconto")
-        ' Combos 5 and 7 list idmastro = 4 accounts with this idprogetto, skip keys ending in
+        ' Combos 5, 6 and 7 list idmastro = 4 accounts with this idprogetto, skip keys ending in
         ' ".0", and exclude accounts already used as a tipoanagrafica's own account.
         sql = "SELECT idconto, contoreport + ' ' + Nomeconto as nomeconto from conti"
         sql = sql & vbCrLf & " where idmastro = 4    "
@@ -257,6 +262,7 @@ Friend Class TabelleBustePaga
         sql = sql & vbCrLf & " and not exists (select idconto from tipoanagrafica where tipoanagrafica.idconto = conti.idconto)"
         sql = sql & vbCrLf & " order by contoreport + ' ' + Nomeconto"
         CaricaCB(DcCombo5, sql, "Nomeconto", "idconto")
+        CaricaCB(DcCombo6, sql, "Nomeconto", "idconto")
         CaricaCB(DcCombo7, sql, "Nomeconto", "idconto")
         Visualizza()
 
