@@ -13,7 +13,7 @@ Module TreatForms
             ReDim Preserve L_Form(I_load)
             L_Form(I_load) = NomeForm
         End If
-        If LCase(NomeForm) = "Avvio_Azienda" Or IsNt(NomeForm) = True Then
+        If LCase(NomeForm) = "avvio_azienda" Or IsNt(NomeForm) = True Then
             ReDim L_Form(0)
             L_Form(0) = NomeForm
             I_load = 0
