@@ -65,6 +65,7 @@ Module VerDb
             Return Indirizzo
         End If
 Fine:   'errore su Sql
+        If (Cn_Db.State And ObjectStateEnum.adStateOpen) <> 0 Then Cn_Db.Close()
         Return Indirizzo
 
     End Function
@@ -97,6 +98,8 @@ Fine:   'errore su Sql
         Cn_Db.Close()
         Exit Function
 fine:
+        If (RcdSql.State And ObjectStateEnum.adStateOpen) <> 0 Then RcdSql.Close()
+        If (Cn_Db.State And ObjectStateEnum.adStateOpen) <> 0 Then Cn_Db.Close()
         VerificaAttachDB = True
 
     End Function
@@ -116,14 +119,17 @@ fine:
         Stringa = Stringa & ";"
 
         Cn_Db.Open(Stringa)
-        RcdSql.Open("SELECT * FROM master.dbo.sysdatabases WHERE Filename ='" & Replace(Indirizzo, "'", "''") & "' ", Cn_Db, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
-        If RcdSql.EOF = False Then
-            VerificaFileDB = True
-        Else
-            VerificaFileDB = False
-        End If
-        RcdSql.Close()
-        Cn_Db.Close()
+        Try
+            RcdSql.Open("SELECT * FROM master.dbo.sysdatabases WHERE Filename ='" & Replace(Indirizzo, "'", "''") & "' ", Cn_Db, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+            If RcdSql.EOF = False Then
+                VerificaFileDB = True
+            Else
+                VerificaFileDB = False
+            End If
+        Finally
+            If (RcdSql.State And ObjectStateEnum.adStateOpen) <> 0 Then RcdSql.Close()
+            Cn_Db.Close()
+        End Try
     End Function
 
     ''' <summary>
