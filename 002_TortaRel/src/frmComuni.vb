@@ -192,15 +192,16 @@ Friend Class frmComuni
             rrcd1.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
             rrcd1.MoveFirst()
         End If
-        On Error Resume Next
+        On Error GoTo ErroreSalvataggio
         rrcd1.Fields("DES_COMUNE").Value = DES_COMUNE.Text
         ' An empty province is not written, so clearing the box while editing keeps the stored
         ' province.
         If Not IsNt(Mid(DES_PROVIN.Text, 1, 2)) Then
             rrcd1.Fields("DES_PROVIN").Value = Mid(DES_PROVIN.Text, 1, 2)
         End If
-        ' The postal code is cut to 5 characters and the province to 2, whatever was typed.
-        rrcd1.Fields("COD_CAP").Value = Mid(COD_CAP.Text, 1, 5)
+        ' The postal code is cut to 5 characters and the province to 2, whatever was typed. An
+        ' empty postal code is not written either, as a town may have none.
+        If Not IsNt(Mid(COD_CAP.Text, 1, 5)) Then rrcd1.Fields("COD_CAP").Value = Mid(COD_CAP.Text, 1, 5)
         rrcd1.Fields("IdStato").Value = C_Stato
         rrcd1.Update()
         Close_rrcd()
@@ -209,6 +210,15 @@ Friend Class frmComuni
         ' picked again.
         Azzera()
         ridimensiona()
+        Me.Cursor = System.Windows.Forms.Cursors.Default
+        Exit Sub
+ErroreSalvataggio:
+        MsgBox(Err.Description)
+        Resume AnnullaSalvataggio
+AnnullaSalvataggio:
+        On Error Resume Next
+        rrcd1.CancelUpdate()
+        Close_rrcd()
         Me.Cursor = System.Windows.Forms.Cursors.Default
     End Sub
     Private Sub Azzera()

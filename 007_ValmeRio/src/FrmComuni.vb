@@ -197,17 +197,18 @@ Friend Class FrmComuni
             rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             rrcd1.MoveFirst()
         End If
-        ' From here on, errors in field assignment, Update and close are skipped, so the form is
-        ' cleared and the grid reloaded whether or not the write succeeded.
-        On Error Resume Next
+        ' From here on, an error in field assignment or Update shows its message, cancels the
+        ' write and leaves the form as it is.
+        On Error GoTo ErroreSalvataggio
         rrcd1.Fields("DES_COMUNE").Value = DES_COMUNE.Text
         ' A blank province leaves the stored value unchanged instead of clearing it. Only the
         ' first two characters are kept.
         If Not IsNt(Mid(DES_PROVIN.Text, 1, 2)) Then
             rrcd1.Fields("DES_PROVIN").Value = Mid(DES_PROVIN.Text, 1, 2)
         End If
-        ' The postal code is cut to five characters; "123456" is saved as "12345".
-        rrcd1.Fields("COD_CAP").Value = Mid(COD_CAP.Text, 1, 5)
+        ' The postal code is cut to five characters; "123456" is saved as "12345". An empty one
+        ' is not written, as a town may have none.
+        If Not IsNt(Mid(COD_CAP.Text, 1, 5)) Then rrcd1.Fields("COD_CAP").Value = Mid(COD_CAP.Text, 1, 5)
         rrcd1.Fields("IdStato").Value = C_Stato
 
 
@@ -216,6 +217,15 @@ Friend Class FrmComuni
         On Error Resume Next
         Azzera()
         Ridimensiona()
+        Cursor = Cursors.Default
+        Exit Sub
+ErroreSalvataggio:
+        MsgBox(Err.Description)
+        Resume AnnullaSalvataggio
+AnnullaSalvataggio:
+        On Error Resume Next
+        rrcd1.CancelUpdate()
+        Close_rrcd()
         Cursor = Cursors.Default
     End Sub
 
