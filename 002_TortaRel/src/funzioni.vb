@@ -174,7 +174,7 @@ eliminaRec:
         Dim rs As New ADODB.Recordset
         rs.Open(sql, cn, adOpenKeyset, adLockPessimistic)
         ' Any non-empty InfoEuro counts as True, whatever its value.
-        If rs.EOF = False And IsNt(rs("InfoEuro").Value) = False Then
+        If rs.EOF = False AndAlso IsNt(rs("InfoEuro").Value) = False Then
             progettoInforEuro = True
         End If
         rs.Close()
@@ -309,7 +309,9 @@ eliminaRec:
         oAccess = New Microsoft.Office.Interop.Access.Application
         On Error GoTo eliminaRec
 
-        oAccess = CreateObject("Access.Application")
+        If oAccess Is Nothing Then
+            oAccess = CreateObject("Access.Application")
+        End If
         oAccess.OpenCurrentDatabase(FileMDB)
         oAccess.Visible = True 'vedi il file .
         ' Access stays open and visible in preview for the user. Nothing here closes it.
@@ -333,7 +335,9 @@ eliminaRec:
         oAccess = New Microsoft.Office.Interop.Access.Application
         On Error GoTo eliminaRec
 
-        oAccess = CreateObject("Access.Application")
+        If oAccess Is Nothing Then
+            oAccess = CreateObject("Access.Application")
+        End If
         oAccess.OpenCurrentDatabase(FileMDB)
         oAccess.Visible = True 'vedi il file .
         ' Modalità is passed as the report view.
@@ -396,10 +400,10 @@ eliminaRec:
                 Exit Function
             End If
             'prendi la data definitiva del progetto
-            IdDate = rr1.Fields("iddate").Value
-            If IsNt(IdDate) Then
+            If IsNt(rr1.Fields("iddate").Value) Then
                 GoTo leggi
             End If
+            IdDate = rr1.Fields("iddate").Value
             ' The transaction date must be strictly after the project's closing date. An equal
             ' date is rejected.
             If DateTime.Compare(rr.Fields("dataTransazione").Value, rr1.Fields("iddate").Value) > 0 Then
@@ -454,6 +458,7 @@ prossimo:
         rsd.Open("Select * from contatorepd", cn, adOpenDynamic, adLockOptimistic)
         ' An empty iddate returns False, so every date is treated as closed.
         If IsNt(rsd!iddate.Value) Then
+            rsd.Close()
             Exit Function
         End If
 

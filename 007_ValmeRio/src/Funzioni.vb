@@ -287,7 +287,7 @@ L1:
 				
 			Rs.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 			
-			If  Not Rs.EOF And Not IsNt(Rs.Fields("InfoEuro").Value) Then
+			If  Not Rs.EOF AndAlso Not IsNt(Rs.Fields("InfoEuro").Value) Then
 				ProgettoInforEuro = True
 			End If
 			
@@ -569,9 +569,7 @@ L1:
                     Exit Function
                 End If
 
-                DataReport = Rp.Fields("iddate").Value
-
-                If IsNt(DataReport) Then
+                If IsNt(Rp.Fields("iddate").Value) Then
                 Else
                     ' A transaction on or before the project's date is refused.
                     If CDate(Rs.Fields("dataTransazione").Value) <= CDate(Rp.Fields("iddate").Value) Then
@@ -637,7 +635,7 @@ L1:
                 If Not Rb.EOF Then
                     If iddate > Rb.Fields("iddate").Value Then
                     Else
-                        Exit Function
+                        Rb.Close() : Exit Function
                     End If
                 Else
                 End If

@@ -19,9 +19,9 @@ Module GestioneAccess
 
         Dim accesso As New Microsoft.Office.Interop.Access.Application
 
-        ' If CreateObject fails, the error is skipped and accesso keeps the instance made by New.
+        ' CreateObject runs only when New made no instance; if it fails, the error is skipped.
         On Error Resume Next
-        accesso = CreateObject("Access.Application")
+        If accesso Is Nothing Then accesso = CreateObject("Access.Application")
 
         ' From here any failure jumps to Errore, so callers get a message box, never an exception.
         On Error GoTo Errore
@@ -47,7 +47,7 @@ Errore:
         Dim accesso As New Microsoft.Office.Interop.Access.Application
 
         On Error Resume Next
-        accesso = CreateObject("Access.Application")
+        If accesso Is Nothing Then accesso = CreateObject("Access.Application")
 
         On Error GoTo Errore
 
