@@ -200,7 +200,7 @@ Partial Module funzioni_leggi_conto_fornitori
                     sSql = sSql & " donazioniricevute"
                     sSql = sSql & " where idautonumber = " & ValoreNumerico(C_Donazione)
                     .Open(sSql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-                    If Not IsNt(.Fields("DataDonazione").Value) Then
+                    If Not .EOF AndAlso Not IsNt(.Fields("DataDonazione").Value) Then
                         F_DataUltima = .Fields("DataDonazione").Value
                     End If
                 End If
