@@ -83,7 +83,7 @@ Partial Module funzioni_leggi_conto_fornitori
 					Md = DateDiff(DateInterval.Month, CDate(Iddate), CDate(.Fields("DataFine").Value))
 				End If
 				If IsNothing.IsNt(.Fields("Donazione").Value) = False Then
-					If IsNothing.IsNt(Mn) = False Then
+					If IsNothing.IsNt(Mn) = False And Mn <> 0 Then
 						F_Invii = CDec(F_Invii + ((.Fields("Donazione").Value / Mn) * Md))
 					End If
 				End If
@@ -130,10 +130,9 @@ Partial Module funzioni_leggi_conto_fornitori
 		sqll = sqll & " and" & StringaData(IdFine)
 		
 		With rsF
-			' From here any runtime error resumes at the next statement, including errors inside
-			' the loop. A failing query therefore leaves whatever total has built up so far
-			' instead of raising.
-			On Error GoTo err_
+			' From here any runtime error, including errors inside the loop, is raised to the
+			' caller, so a failing query never returns a partial total.
+			On Error GoTo 0
 			.Open(sqll, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
 			If .EOF = False Then
 				If IsNothing.IsNt(.Fields("Donazione").Value) = False Then
@@ -146,12 +145,15 @@ Partial Module funzioni_leggi_conto_fornitori
 		
 		
 		' The pro-rated part sums donazione alone, while the full sum above adds dono too. Rows
-		' are chosen only by an end before IdFine, with no lower bound on the start.
+		' are those that start before Iddate and end inside the window.
 		sqll = "select sum(donazione) as donazione, datainizio, datafine  from donazioniinviate"
 		sqll = sqll & " where "
 		sqll = sqll & " idDonazione = " & ValoreNumerico(idRigaDonazione)
 		sqll = sqll & "  and"
-		sqll = sqll & " datafine < " & MinoreStringaData(IdFine)
+		sqll = sqll & " datainizio < " & StringaData(Iddate)
+		sqll = sqll & " and"
+		sqll = sqll & " datafine between" & StringaData(Iddate)
+		sqll = sqll & " and" & StringaData(IdFine)
 		
 		sqll = sqll & " group by datainizio, datafine "
 		
@@ -168,7 +170,7 @@ Partial Module funzioni_leggi_conto_fornitori
 				If IsNothing.IsNt(.Fields("Donazione").Value) = False Then
 					
 					Importo = CDbl(.Fields("Donazione").Value)
-					If IsNothing.IsNt(Mn) = False Then
+					If IsNothing.IsNt(Mn) = False And Mn <> 0 Then
 						F_InviiTotale = CDec(F_InviiTotale + ((Importo / Mn) * Md))
 					End If
 				End If
