@@ -447,9 +447,9 @@ Partial Module funzioni_leggi_conto_fornitori
                 DataMinProgetto = rs!DataRegistrazione.Value
             End If
             If Not IsNt(rs!datareport.Value) Then
-                ' The report date replaces the transaction date only when it is strictly earlier.
+                ' The report date is used when there is no transaction date or when it is strictly earlier.
                 ' On equal dates the transaction date is kept.
-                If CDate(rs!datareport.Value) < CDate(rs!DataRegistrazione.Value) Then
+                If IsNt(rs!DataRegistrazione.Value) OrElse CDate(rs!datareport.Value) < CDate(rs!DataRegistrazione.Value) Then
                     DataMinProgetto = CDate(rs!datareport.Value)
                 End If
             End If
@@ -464,7 +464,7 @@ Partial Module funzioni_leggi_conto_fornitori
                     DataMinProgetto = CDate(rs!DataRegistrazione.Value)
                 End If
                 If Not IsNt(rs!datareport.Value) Then
-                    If CDate(rs!datareport.Value) < CDate(rs!DataRegistrazione.Value) Then
+                    If IsNt(rs!DataRegistrazione.Value) OrElse CDate(rs!datareport.Value) < CDate(rs!DataRegistrazione.Value) Then
                         DataMinProgetto = CDate(rs!datareport.Value)
                     End If
                 End If

@@ -79,7 +79,7 @@ Partial Module Funzioni_leggi_conto_fornitori
         If Not rs.EOF = True Then
             If Not IsNt(rs.Fields("DataRegistrazione").Value) Then DataMinProgetto = rs.Fields("DataRegistrazione").Value
             If Not IsNt(rs.Fields("DataReport").Value) Then
-                If CDate(rs.Fields("DataReport").Value) < CDate(rs.Fields("DataRegistrazione").Value) Then
+                If IsNt(rs.Fields("DataRegistrazione").Value) OrElse CDate(rs.Fields("DataReport").Value) < CDate(rs.Fields("DataRegistrazione").Value) Then
                     DataMinProgetto = (rs.Fields("DataReport").Value)
                 End If
             End If
@@ -91,7 +91,7 @@ Partial Module Funzioni_leggi_conto_fornitori
             If Not rs.EOF = True Then
                 If Not IsNt(rs.Fields("DataRegistrazione").Value) Then DataMinProgetto = rs.Fields("DataRegistrazione").Value
                 If Not IsNt(rs.Fields("DataReport").Value) Then
-                    If CDate(rs.Fields("DataReport").Value) < CDate(rs.Fields("DataRegistrazione").Value) Then
+                    If IsNt(rs.Fields("DataRegistrazione").Value) OrElse CDate(rs.Fields("DataReport").Value) < CDate(rs.Fields("DataRegistrazione").Value) Then
                         DataMinProgetto = (rs.Fields("DataReport").Value)
                     End If
                 End If
