@@ -7,7 +7,7 @@ Partial Module funzioni_leggi_conto_fornitori
         End If
         Dim Rec As New ADODB.Recordset
         Dim StrSql As String
-        On Error GoTo salta
+        On Error GoTo errore
 salta:
         StrSql = "Select min(datatransazione) as DataRegistrazione from partitadoppia where idprogettorendiconto = " & Id_progetto
         Rec.Open(StrSql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
@@ -35,6 +35,10 @@ salta:
         Rec.Close()
         ' When neither query produced a date, the range starts on 1 January of the current year.
         If IsNt(DataMinimaProgetto) Then DataMinimaProgetto = DateSerial(Year(Today), 1, 1)
+        Exit Function
+errore:
+        If Rec.State = ADODB.ObjectStateEnum.adStateOpen Then Rec.Close()
+        If IsNt(DataMinimaProgetto) Then DataMinimaProgetto = DateSerial(Year(Today), 1, 1)
 
     End Function
     Function DataMaxProgetto() As Date
@@ -44,7 +48,7 @@ salta:
         End If
         Dim Rec As New ADODB.Recordset
         Dim StrSql As String
-        On Error GoTo salta
+        On Error GoTo errore
 salta:
         StrSql = "Select datatransazione as DataRegistrazione from partitadoppia where idprogettorendiconto = " & Id_progetto
         ' Descending order puts the latest date in the first row, which is the only row read.
@@ -70,6 +74,10 @@ salta:
         Rec.Close()
         ' Unlike DataMinimaProgetto, the fallback here is F_DataEsercizio, not 1 January.
         If IsNt(DataMaxProgetto) Then DataMaxProgetto = F_DataEsercizio()
+        Exit Function
+errore:
+        If Rec.State = ADODB.ObjectStateEnum.adStateOpen Then Rec.Close()
+        If IsNt(DataMaxProgetto) Then DataMaxProgetto = F_DataEsercizio()
     End Function
     Function DataMinima() As Date
         Dim Rec As New ADODB.Recordset
@@ -83,7 +91,7 @@ salta:
             End If
 
             If Not IsNt(Rec.Fields("datareport").Value) Then
-                If Rec.Fields("datareport").Value < Rec.Fields("DataRegistrazione").Value Then
+                If IsNt(Rec.Fields("DataRegistrazione").Value) OrElse Rec.Fields("datareport").Value < Rec.Fields("DataRegistrazione").Value Then
                     DataMinima = Rec.Fields("datareport").Value
                 End If
             End If
@@ -113,7 +121,7 @@ salta:
             End If
 
             If Not IsNt(Rec.Fields("datareport").Value) Then
-                If Rec.Fields("datareport").Value < Rec.Fields("DataRegistrazione").Value Then
+                If IsNt(Rec.Fields("DataRegistrazione").Value) OrElse Rec.Fields("datareport").Value < Rec.Fields("DataRegistrazione").Value Then
                     DataMinimaConto = Rec.Fields("datareport").Value
                 End If
             End If
@@ -140,7 +148,7 @@ salta:
 
                 If Not IsNt(Rec.Fields("datareport").Value) Then
                     '15/03/2009
-                    If CDate(Rec.Fields("datareport").Value) < CDate(Rec.Fields("DataRegistrazione").Value) Then
+                    If IsNt(Rec.Fields("DataRegistrazione").Value) OrElse CDate(Rec.Fields("datareport").Value) < CDate(Rec.Fields("DataRegistrazione").Value) Then
                         DataMinimaGruppo = Rec.Fields("datareport").Value
                     End If
                 End If
@@ -165,7 +173,7 @@ salta:
                     End If
 
                     If Not IsNt(Rec.Fields("datareport").Value) Then
-                        If CDate(Rec.Fields("datareport").Value) < CDate(Rec.Fields("DataRegistrazione").Value) Then
+                        If IsNt(Rec.Fields("DataRegistrazione").Value) OrElse CDate(Rec.Fields("datareport").Value) < CDate(Rec.Fields("DataRegistrazione").Value) Then
                             DataMinimaGruppo = Rec.Fields("datareport").Value
                         End If
                     End If

@@ -114,7 +114,6 @@ Partial Module Funzioni_leggi_conto_fornitori
         Rs = New ADODB.Recordset
 
         On Error GoTo err_DataMinimaProgetto
-err_DataMinimaProgetto:
 
         ' Transaction and report minima come from two separate queries. The report date wins only
         ' when it is earlier than the transaction minimum already found.
@@ -141,6 +140,10 @@ err_DataMinimaProgetto:
         If IsNt(DataMinimaProgetto) Then
             DataMinimaProgetto = DateSerial(Year(Today), 1, 1)
         End If
+        Exit Function
+err_DataMinimaProgetto:
+        If Rs.State = ADODB.ObjectStateEnum.adStateOpen Then Rs.Close()
+        If IsNt(DataMinimaProgetto) Then DataMinimaProgetto = DateSerial(Year(Today), 1, 1)
     End Function
     Public Function DataMaxProgetto() As Date
         Dim Rs As ADODB.Recordset
@@ -151,7 +154,6 @@ err_DataMinimaProgetto:
         Rs = New ADODB.Recordset
 
         On Error GoTo err_DataMaxProgetto
-err_DataMaxProgetto:
 
         ' The newest transaction date is read from the first row of a descending sort. Only that
         ' row is read, so it takes the place of MAX(datatransazione).
@@ -182,6 +184,10 @@ err_DataMaxProgetto:
         If IsNt(DataMaxProgetto) Then
             DataMaxProgetto = F_DataEsercizio()
         End If
+        Exit Function
+err_DataMaxProgetto:
+        If Rs.State = ADODB.ObjectStateEnum.adStateOpen Then Rs.Close()
+        If IsNt(DataMaxProgetto) Then DataMaxProgetto = F_DataEsercizio()
     End Function
     Public Function DataMinima() As Date
         Dim Rs As New ADODB.Recordset
@@ -190,7 +196,7 @@ err_DataMaxProgetto:
         If Not Rs.EOF = True Then
             If Not IsNt(Rs.Fields("DataRegistrazione").Value) Then DataMinima = (Rs.Fields("DataRegistrazione").Value)
             If Not IsNt(Rs.Fields("DataReport").Value) Then
-                If Rs.Fields("DataReport").Value < Rs.Fields("DataRegistrazione").Value Then
+                If IsNt(Rs.Fields("DataRegistrazione").Value) OrElse Rs.Fields("DataReport").Value < Rs.Fields("DataRegistrazione").Value Then
                     DataMinima = (Rs.Fields("DataReport").Value)
                 End If
             End If
@@ -219,7 +225,7 @@ err_DataMaxProgetto:
                 DataMinimaConto = Rs.Fields("DataRegistrazione").Value
             End If
             If Not IsNt(Rs.Fields("DataReport").Value) Then
-                If Rs.Fields("DataReport").Value < Rs.Fields("DataRegistrazione").Value Then
+                If IsNt(Rs.Fields("DataRegistrazione").Value) OrElse Rs.Fields("DataReport").Value < Rs.Fields("DataRegistrazione").Value Then
                     DataMinimaConto = Rs.Fields("DataReport").Value
                 End If
             End If
@@ -240,7 +246,7 @@ err_DataMaxProgetto:
             If Not Rs.EOF = True Then
                 If Not IsNt(Rs.Fields("DataRegistrazione").Value) Then DataMinimaGruppo = (Rs.Fields("DataRegistrazione").Value)
                 If Not IsNt(Rs.Fields("DataReport").Value) Then
-                    If CDate(Rs.Fields("DataReport").Value) < CDate(Rs.Fields("DataRegistrazione").Value) Then
+                    If IsNt(Rs.Fields("DataRegistrazione").Value) OrElse CDate(Rs.Fields("DataReport").Value) < CDate(Rs.Fields("DataRegistrazione").Value) Then
                         DataMinimaGruppo = (Rs.Fields("DataReport").Value)
                     End If
                 End If
@@ -260,7 +266,7 @@ err_DataMaxProgetto:
                         DataMinimaGruppo = Rs.Fields("DataRegistrazione").Value
                     End If
                     If Not IsNt(Rs.Fields("DataReport").Value) Then
-                        If CDate(Rs.Fields("DataReport").Value) < CDate(Rs.Fields("DataRegistrazione").Value) Then
+                        If IsNt(Rs.Fields("DataRegistrazione").Value) OrElse CDate(Rs.Fields("DataReport").Value) < CDate(Rs.Fields("DataRegistrazione").Value) Then
                             DataMinimaGruppo = Rs.Fields("DataReport").Value
                         End If
                     End If
