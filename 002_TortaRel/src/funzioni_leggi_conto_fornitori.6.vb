@@ -437,6 +437,7 @@ Mancagruppo:
         rs.Close()
 
 Errore:
+        If rs.State <> 0 Then rs.Close()
 
     End Function
     ''' <summary>
@@ -490,7 +491,7 @@ Mancainviosede:
         'Anagrafica
         sSql = "Select * from TipoAnagrafica where IdTipoAnagrafica = " & F_IdTipoAnagrafica(idContatto)
         rs.Open(sSql, cn, 1, 2)
-        If rs.EOF = False Then
+        If rs.EOF = False AndAlso IsNt(rs.Fields.Item("idconto1").Value) = False Then
             IdContoRiLeggi_1 = rs.Fields.Item("idconto1").Value
         End If
         rs.Close()

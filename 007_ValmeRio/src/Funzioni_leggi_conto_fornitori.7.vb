@@ -156,8 +156,8 @@ ERR_F_TipoAnagraficaDebito:
         Dim rs As New ADODB.Recordset
         Ssql = "Select * from TipoAnagrafica where IdTipoAnagrafica = " & F_IdTipoAnagrafica(idContatto)
         rs.Open(Ssql, cn, adOpenKeyset, adLockPessimistic)
-        If rs.EOF = False Then
-            ' idconto1 is read without a null check, unlike idconto in IdContoRiLeggi.
+        ' An empty idconto1 gives 0, as an empty idconto does in IdContoRiLeggi.
+        If rs.EOF = False AndAlso IsNt(rs("idconto1").Value) = False Then
             IdContoRiLeggi_1 = rs("idconto1").Value
         End If
         rs.Close()
