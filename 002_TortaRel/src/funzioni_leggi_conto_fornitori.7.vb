@@ -519,9 +519,9 @@ Partial Module funzioni_leggi_conto_fornitori
 
         Rk.Open("SELECT  IDConto From TabellaContiUtiliTransfersHq where id = 21 ", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If Not Rk.EOF Then
-            C_Conto = Rk.Fields("idconto").Value
 
             If Not IsNt(Rk.Fields("idconto").Value) Then
+                C_Conto = Rk.Fields("idconto").Value
                 Id_GruppoIntroiti = funzioni.Conto_Collegato(C_Conto)
             End If
         End If
