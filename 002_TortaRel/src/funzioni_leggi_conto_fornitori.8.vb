@@ -361,7 +361,7 @@ Partial Module funzioni_leggi_conto_fornitori
                       ADODB.LockTypeEnum.adLockPessimistic)
         If Not rs1.EOF Then
             rs1.MoveFirst()
-            Valore = rs1.Fields("idconto").Value
+            If Not IsNt(rs1.Fields("idconto").Value) Then Valore = rs1.Fields("idconto").Value
         End If
 
         rs1.Close()
@@ -620,7 +620,7 @@ Partial Module funzioni_leggi_conto_fornitori
         Dim rsTemp As New ADODB.Recordset
         ' The first row returned is taken as local cash and the next as local bank, both from the
         ' idconto column.
-        sSql = "select * from TabellaContiUtiliTransfersHq where id >9"
+        sSql = "select * from TabellaContiUtiliTransfersHq where id >9 order by id"
         rsTemp.Open(sSql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         rsTemp.MoveFirst()
@@ -647,13 +647,13 @@ Partial Module funzioni_leggi_conto_fornitori
 
         arrConto(0) = Id_contoApertura()
         arrConto(1) = Id_contoChiusuraE()
-        arrConto(2) = Id_contoApertura()
-        arrConto(3) = Id_contoApertura()
+        arrConto(2) = F_ContoAvanzoEsercizioE()
+        arrConto(3) = F_ContoAvanzoEsercizioP()
         arrConto(4) = Id_contoChiusuraP()
-        arrConto(5) = Id_contoApertura()
-        arrConto(6) = Id_contoApertura()
-        arrConto(7) = Id_contoApertura()
-        arrConto(8) = Id_contoApertura()
+        arrConto(5) = Id_ContoAperturaMagazzinoIniziale()
+        arrConto(6) = Id_ContoRimanenze()
+        arrConto(7) = IdContoUtiliRiga(8)
+        arrConto(8) = IdContoUtiliRiga(9)
 
         ' The loop counter is the shared variabili.i, so its value after this sub is 9.
         For variabili.i = 0 To 8
@@ -667,6 +667,18 @@ Partial Module funzioni_leggi_conto_fornitori
         Next
 
     End Sub
+
+    Private Function IdContoUtiliRiga(ByVal Riga As Integer) As Double
+        Dim rs1 As New ADODB.Recordset
+        Dim Valore As Double = 0
+        rs1.Open("SELECT  * From TabellaContiUtili where id = " & Riga, cn, ADODB.CursorTypeEnum.adOpenKeyset,
+                      ADODB.LockTypeEnum.adLockPessimistic)
+        If Not rs1.EOF Then
+            If Not IsNt(rs1.Fields("idconto").Value) Then Valore = rs1.Fields("idconto").Value
+        End If
+        rs1.Close()
+        Return Valore
+    End Function
 
     Function Id_contoSopravvenienzeAttive() As Double
 
