@@ -260,8 +260,8 @@ Partial Module funzioni_leggi_conto_fornitori
         rsR.Open("select * from contatti where idcontatto = " & Val(idContatto), cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         '
         If rsR.EOF = False Then 'VERIFICO SE LETTO qualcosa
-            ' An empty string means either a Null idContatto or no matching contact.
-            RagioneSociale = rsR.Fields("nomesocietà").Value
+            ' An empty string means a Null idContatto, no matching contact or a Null company name.
+            If IsNt(rsR.Fields("nomesocietà").Value) = False Then RagioneSociale = rsR.Fields("nomesocietà").Value
         End If
         '
         rsR.Close()
@@ -384,7 +384,7 @@ Partial Module funzioni_leggi_conto_fornitori
         '
         F_StatoContatto = 1
         '
-        If IsNt(Id_progetto) = True Then Exit Function
+        If IsNt(C_Contatto) = True Then Exit Function
         '
         sSql = "select * from contatti"
         ' A missing contact or a Null IdStato returns status 1.

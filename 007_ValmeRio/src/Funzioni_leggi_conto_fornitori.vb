@@ -302,7 +302,7 @@ If IsNt(idContatto) = True Then Exit Function
     RR = New ADODB.Recordset
         RR.Open("select * from contatti where idcontatto = " & NumeroSql(idContatto), cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If RR.EOF = False Then
-        RagioneSociale = RR.Fields("nomesocietà").Value
+        If IsNt(RR.Fields("nomesocietà").Value) = False Then RagioneSociale = RR.Fields("nomesocietà").Value
         End If
 
         RR.Close()
@@ -396,7 +396,7 @@ Dim RR As ADODB.Recordset
     RR = New ADODB.Recordset
 
 F_StatoContatto = 1
-If IsNt(Id_Progetto) = True Then Exit Function
+If IsNt(C_Contatto) = True Then Exit Function
     Ssql = "select * from contatti"
     Ssql = Ssql & " where idcontatto =" & NumeroSql(C_Contatto)
 
