@@ -162,8 +162,9 @@ Chiudi:
 		Exit Sub
 
 ERri:
-		' Errors are skipped silently and the statement after the failing one runs. One bad table
+		' Errors are shown to the user and the statement after the failing one runs. One bad table
 		' does not stop the loop.
+		MsgBox(Err.Description)
 		Resume Next
 	End Sub
 	''' <summary>

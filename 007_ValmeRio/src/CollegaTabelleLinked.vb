@@ -30,8 +30,8 @@ Module CollegaTabelleLinked
 
         ApriDbSede.Stringa = "Npw_server"
 
-        ' From here any error jumps to ERRORE, whose Resume Next carries on at the next statement,
-        ' so a failure on one table never stops the loop and is never reported to the caller.
+        ' From here any error jumps to ERRORE, which shows it and resumes at the next statement,
+        ' so a failure on one table never stops the loop.
         On Error GoTo ERRORE
         If IsNt(cat.Tables.Count) = True Then FormRefreshLinks.Close() : Exit Sub
         cat.Tables.Refresh()
@@ -120,7 +120,7 @@ PROSSIMO:
 
         Exit Sub
 ERRORE:
-
+        MsgBox(Err.Description)
         Resume Next
 
     End Sub
