@@ -80,7 +80,7 @@ Friend Class FormRegistraAziendeNeiDns
         nRet = SQLConfigDataSourceW(Nothing, RequestFlags.ODBC_ADD_DSN, "SQL Server", sAttributes)
         If nRet = 0 Then
         End If
-        Return CreateDSN
+        Return nRet <> 0
 		
 	End Function
 	
@@ -117,7 +117,7 @@ Friend Class FormRegistraAziendeNeiDns
         If nRet = 0 Then
             MessageBox.Show("Failed to update ODBC data source!!")
         End If
-        Return UpdateDSN
+        Return nRet <> 0
 		
 	End Function
 
@@ -249,6 +249,7 @@ L1:
         ' File write errors are ignored. ControllaS and ControllaSL write the same six files, two
         ' each with the shared and local connection strings and one each with the server names.
         On Error Resume Next
+        cn.Close()
         Nomef = "C:\Coge\Leggi_Server.txt"
         ScritturaTesto(Nomef, ConnRemota.Text)
         Nomef = "C:\Coge\IndirizzoServer.txt"
@@ -445,7 +446,7 @@ ErroreTemp:
         sConnect = sConnect & "UID=" & ";"
         sConnect = sConnect & "PWD=" & ";"
         Dim sTrusted As String
-        sTrusted = "Thrusted connection=true;"
+        sTrusted = "Trusted_Connection=yes;"
         sConnect = sConnect & sTrusted
         Sconnect1 = sConnect & "database=cogedatiazienda"
 
@@ -546,7 +547,7 @@ Err:
         Sconnect1 = Sconnect1 & "UID=" & ";"
         Sconnect1 = Sconnect1 & "PWD=" & ";"
 
-        sTrusted = "Thrusted connection=true;"
+        sTrusted = "Trusted_Connection=yes;"
         sConnect = sConnect & sTrusted
         Sconnect1 = sConnect
 
@@ -625,7 +626,7 @@ Multi:
     End Sub
 
     Private Sub Nome_Odbc_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Nome_Odbc.Leave
-        If IsNt(Nome_Odbc) Then
+        If IsNt(Nome_Odbc.Text) Then
             MsgBox("Inserire un valore")
             Nome_Odbc.Focus()
         Else
@@ -676,7 +677,7 @@ Multi:
         sConnect = sConnect & "PWD=" & ";"
         Sconnect1 = Sconnect1 & "UID=" & ";"
         Sconnect1 = Sconnect1 & "PWD=" & ";"
-        sTrusted = "Thrusted connection=true;"
+        sTrusted = "Trusted_Connection=yes;"
         sConnect = sConnect & sTrusted
         Sconnect1 = sConnect
 
@@ -749,7 +750,7 @@ Errori:
             ' This reuses the id from the last committed selection, not the typed text.
             If Not IsNt(C_id) Then
                 With txtDatabase
-                    cn.Open(Sconnect1)
+                    cn.Open(ConnRemota.Text & "DataBase=cogedatiazienda")
                     rrcd1.Open("Select * from link_programma where id = " & C_id, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                     If Not rrcd1.EOF Then
                         txtDatabase.Text = rrcd1.Fields("dbname").Value
@@ -788,7 +789,7 @@ Errori:
         Sconnect1 = Sconnect1 & "UID=" & ";"
         Sconnect1 = Sconnect1 & "PWD=" & ";"
         Dim sConnect2 As String
-        sConnect2 = "Thrusted connection=true;"
+        sConnect2 = "Trusted_Connection=yes;"
         sConnect = sConnect & sConnect2
         Sconnect1 = sConnect & "DataBase=cogedatiazienda"
 
@@ -843,7 +844,7 @@ Multi:
         sConnect = sConnect & "Server=" & TxtServer.Text & ";"
         sConnect = sConnect & "UID=" & ";"
         sConnect = sConnect & "PWD=" & ";"
-        sTrusted = "Thrusted connection=true;"
+        sTrusted = "Trusted_Connection=yes;"
         sConnect = sConnect & sTrusted
         Sconnect1 = sConnect & "database=cogedatiazienda"
         ConnRemota.Text = sConnect
@@ -937,7 +938,7 @@ Multi:
         Exit Function
 Errori:
         MsgBox(Err.Description)
-        Resume Next
+        Exit Function
 
     End Function
 
@@ -961,7 +962,7 @@ Errori:
         sConnect = sConnect & "UID=" & ";"
         sConnect = sConnect & "PWD=" & ";"
         Dim sConnect2 As String
-        sConnect2 = "Thrusted connection=true;"
+        sConnect2 = "Trusted_Connection=yes;"
         sConnect = sConnect & sConnect2
 
 

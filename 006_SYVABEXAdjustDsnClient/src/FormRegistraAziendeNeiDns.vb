@@ -472,7 +472,7 @@ ErrTxtDatabase_Name:
         sConnect = sConnect & "Server=" & ServerLocale.Text & ";"
         sConnect = sConnect & "UID=" & ";"
         sConnect = sConnect & "PWD=" & ";"
-        Appo_Nometerminale = "Thrusted connection=true;"
+        Appo_Nometerminale = "Trusted_Connection=yes;"
         sConnect = sConnect & Appo_Nometerminale
         On Error GoTo ControlErr
         ConnLocale = sConnect
@@ -627,7 +627,7 @@ Riprova:
             sConnect = sConnect & "UID=" & ";"
             sConnect = sConnect & "PWD=" & ";"
         End If
-        Appo_Nometerminale = "Thrusted connection=true;"
+        Appo_Nometerminale = "Trusted_Connection=yes;"
         sConnect = sConnect & Appo_Nometerminale
         ConnRemota = sConnect
         cn_Aziende.Open(sConnect & "DataBase=cogedatiazienda")
