@@ -282,7 +282,7 @@ errori:
         Call REORGANIZE_Index("Idmacro", "gruppicoge")
         Call REORGANIZE_Index("Idmastro", "conti")
 
-        Call REORGANIZE_Index("IdAreaBil", "AreeBilanci]  ")
+        Call REORGANIZE_Index("IdAreaBil", "AreeBilanci")
         Call REORGANIZE_Index("NumeroTransazione", "PartitaDoppiaRipartizioni")
         Call REORGANIZE_Index("IdSede", "PartitaDoppiaRipartizioni")
         Call REORGANIZE_Index("NumeroTransazione", "PartitaDoppiaRipartizioni")
