@@ -207,8 +207,8 @@ Partial Module AggiungiKeys
         cn.Execute(sql)
 
 
-        ' From here, a failing statement jumps to L0, which resumes at the statement after the one
-        ' that failed.
+        ' From here, a failing statement jumps to L0, which leaves the sub without running the
+        ' statements that follow.
         On Error GoTo L0
         ' The new table has only the columns, defaults and IDENTITY declared here. Indexes,
         ' triggers and permissions on the old PartitaDoppiaUsers are lost with the DROP below and
@@ -271,7 +271,7 @@ Partial Module AggiungiKeys
         ' Stops the normal path before it reaches the handler below.
         Exit Sub
 L0:
-        Resume Next
+        Exit Sub
 
     End Sub
 End Module
