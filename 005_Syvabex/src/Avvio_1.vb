@@ -257,6 +257,7 @@ Friend Class Avvio_1
 		Me.Cursor = Cursors.WaitCursor
 		If AB_Synchro = False Then
             MsgBox(S_NonAutorizzato)
+            Me.Cursor = Cursors.Default
             Exit Sub
 		End If
 		Dim n As String
@@ -392,9 +393,10 @@ Friend Class Avvio_1
         StringaCommitTrans = "   " 'se in SQL si puo mettere questa formula, altrimenti usare la transazione
 
         NomeContabilità = "Partitadoppia"
-        ' Keep only the lowest idautonumber row per project among those with idareabil = 0 and
-        ' delete the rest. This must run before the update below, otherwise every duplicate would
-        ' be remapped to area 1.
+        ' Rows with idareabil = 0 are deleted unless they hold the lowest idautonumber of their
+        ' project, the minimum taken over all of the project's rows (as 007's Avvio_1 does): a
+        ' project whose first row has a real area keeps no area-0 row. This must run before the
+        ' update below, otherwise every duplicate would be remapped to area 1.
         Sql = "Delete From  AreaBilProgetti where idareabil=0 and not idautonumber = (select min(idautonumber) as Minimo from areabilprogetti P where idprogetto= areabilprogetti.idprogetto)"
         EseguiSqlComm(Sql)
 
