@@ -390,7 +390,7 @@ ContiMancanti:
         ' DataTransazione, 5 Data, 6 DataReport, 7 Causale, 8 TitoloBreve, 9 TipoDocumento, 10
         ' Descrizione, 11 ISOVal, 12 ImportoTotaleDocumento. Adding or moving a field shifts every
         ' later index.
-        sql = sql & vbCrLf & " WHERE FE.Id = 1"
+        sql = sql & vbCrLf & " WHERE 1 = 1"
 
         ' Only transactions dated strictly after Id_DataBilancio are listed. A transaction on that
         ' exact date is excluded.

@@ -134,7 +134,7 @@ Partial Friend Class Avvio_contabilita
         sql &= vbNewLine & " INNER JOIN   contatti AS C ON FE.IdContatto = C.IdContatto "
         sql &= vbNewLine & " INNER JOIN   progetti AS P ON FE.IdProgettoRendiconto = P.ID "
         sql &= vbNewLine & " INNER JOIN   FE_TipoDoc AS TD ON FE.TipoDocumento = TD.Codice"
-        sql &= vbNewLine & " WHERE FE.Id = 1"
+        sql &= vbNewLine & " WHERE 1 = 1"
         ' Strictly after the balance-sheet date, so invoices registered on that same day are left
         ' out.
         sql &= vbNewLine & " AND FE.DataTransazione > " & StringaData(Id_DataBilancio)
