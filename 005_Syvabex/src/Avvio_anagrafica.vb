@@ -309,6 +309,8 @@ Partial Friend Class Avvio_anagrafica
         sql = sql & vbCrLf & "        idSede from conti C where (idsede>1) "
         sql = sql & vbCrLf & "       and not exists"
         sql = sql & vbCrLf & "       (select idconto from ContiDipendenze Cs where idconto = c.idconto and idsede=c.idsede)"
+        sql = sql & vbCrLf & "       and not exists"
+        sql = sql & vbCrLf & "       (select idconto from BancheSedi B where B.idconto = c.idconto and B.idsede=c.idsede)"
         sql = sql & vbCrLf & "       and     (c.IdMastro = 3) AND (c.idgruppi LIKE N'C.IV.1.%') and not c.contoreport like '%.0'"
         EseguiSqlComm(sql)
         ' This adds one row for every branch the account is linked to in ContiDipendenze, skipping
@@ -317,7 +319,7 @@ Partial Friend Class Avvio_anagrafica
         sql = sql & vbCrLf & " select conti.idconto,D.idsede from conti inner join contidipendenze D on d.idconto=conti.idconto"
         sql = sql & vbCrLf & " where conti.idgruppi like 'C.IV.1.%' and conti.idmastro = 3 and not conti.contoreport like '%.0' and (not Conti.idsede is null)  "
 
-        sql = sql & vbCrLf & " and not exists (select idconto from banchesedi where conti.idconto =banchesedi.idconto and idsede=banchesedi.idsede)"
+        sql = sql & vbCrLf & " and not exists (select idconto from banchesedi where conti.idconto =banchesedi.idconto and D.idsede=banchesedi.idsede)"
         EseguiSqlComm(sql)
         ' This removes any BancheSedi row whose account is no longer in mastro 3 or no longer
         ' under group C.IV.1. This check does not look at the ".0" contoreport rule.
