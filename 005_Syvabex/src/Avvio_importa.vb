@@ -401,6 +401,7 @@ LeggiQuestoDb:
 
         cn_master.Execute(sql, , )
 
+        cn_master.Close()
         cn_master.Open(ConnServer & ";Database=Master")
         sql = "USE [Master]"
 
@@ -428,7 +429,7 @@ LeggiQuestoDb:
 
         ' This only warns. The restore still goes ahead, and the server decides what happens to
         ' the existing file.
-        If Dir(pathFile, vbNormal) <> "" Then
+        If Dir(pathFile & ".mdf", vbNormal) <> "" Then
             MsgBox("Esiste già un file, che bisogna cancellare")
         End If
         ' Both branches build the same MOVE targets, because pathFile equals pathDati &
@@ -477,7 +478,7 @@ LeggiQuestoDb:
         sql = sql & ";DataBase=" & NomeDbSynchro
 
         cn_temp.Open(sql)
-        Command9.Enabled = True
+        If cn_temp.State = ADODB.ObjectStateEnum.adStateOpen Then Command9.Enabled = True
 
         On Error Resume Next
         sql = "drop procedure LoadDbBackupAsDatabase"
@@ -498,6 +499,12 @@ Errore:
         SalvaInTxtComando(sql)
         Me.Cursor = System.Windows.Forms.Cursors.Default
         Me.Cursor = System.Windows.Forms.Cursors.Default
+        Resume PulisciErrore
+PulisciErrore:
+        On Error Resume Next
+        cn_master.Execute("IF  EXISTS (SELECT * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[LoadDbBackupAsDatabase]') AND type in (N'P', N'PC')) DROP PROCEDURE [dbo].[LoadDbBackupAsDatabase]", , )
+        cn_master.Close()
+        cn_temp.Close()
         Exit Sub
 ErroreTemp:
         Me.Cursor = System.Windows.Forms.Cursors.Default
