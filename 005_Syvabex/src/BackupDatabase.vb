@@ -3,6 +3,7 @@ Option Explicit On
 
 Imports VB = Microsoft.VisualBasic
 Module BackupDatabase
+	Private BackupSpFallito As Boolean
 
 	
 	Public Sub BackupDBLoco(ByRef Nome_DBOr As String, ByRef NomeDbDest As String)
@@ -31,6 +32,7 @@ Module BackupDatabase
 	''' </summary>
 	Public Sub CreaEseguiSpBackup(ByRef Comando As String)
 		Dim strCreaSp As String
+		BackupSpFallito = False
 		
 		Stringa = Leggi_Server & "DATABase=Master"
 		cn_master.Open(Stringa)
@@ -61,6 +63,7 @@ Module BackupDatabase
 		Exit Sub
 errore_modulo: 
 		SalvaInTxtComando(Comando)
+		BackupSpFallito = True
 		cn_master.Close()
 	End Sub
 	Public Sub CreaEseguiSpBackupSynchro(ByRef Comando As String)
@@ -114,7 +117,7 @@ errore_modulo:
 		sql = sql & vbNewLine & " WITH NOFORMAT, INIT,  NAME = N'" & Replace(Nome_Db, "'", "''") & "-Completo Database Backup', SKIP, NOREWIND, NOUNLOAD"
 		cn.Execute(sql)
 		CreaEseguiSpBackup(sql)
-		BackupDb = True
+		If Not BackupSpFallito Then BackupDb = True
 		
     End Function
     Public Function F_IndirizzoBackup() As String
