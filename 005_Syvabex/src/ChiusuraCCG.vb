@@ -366,9 +366,9 @@ Esci_SalCCG:
     End Sub
 
     ''' <summary>
-    ''' Totals over ticked rows only. TDareConv is the ticked currency total minus the avere sum;
-    ''' for example 1,500.00 and 200.00 show 1,300.00. Saldo is the sum of SaldoAvere minus
-    ''' SaldoDare over the same rows.
+    ''' Totals over ticked rows only: TDare, TDareEuro and TDareConv sum SaldoValuta, SaldoEuro and
+    ''' SaldoEuroConv, as the load shows them. Saldo is the sum of SaldoAvere minus SaldoDare over
+    ''' the same rows.
     ''' </summary>
     Private Sub CalcolaTotaliCCG()
 		On Error Resume Next
@@ -384,7 +384,7 @@ Esci_SalCCG:
 
 		' ricava i totali delle partite aperte
 		With rrcd1
-			sql = "select sum(SaldoValuta) as dare, sum(Importoprelievi) as avere from " & NomeTabellaCCG
+			sql = "select sum(SaldoValuta) as dare, sum(SaldoEuro) as avere, sum(SaldoEuroConv) as conv from " & NomeTabellaCCG
 			sql = sql & vbCrLf & " WHERE Spunta = 1 "
 
 			.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
@@ -408,7 +408,8 @@ Esci_SalCCG:
 				End If
 
 			End If
-			imp = Impdare - importoE
+			imp = 0
+			If Not .EOF AndAlso Not IsDBNull(.Fields("conv").Value) Then imp = .Fields("conv").Value
 			TDareConv.Text = FormatNumber(imp, 2)
 			.Close()
 		End With
@@ -495,9 +496,9 @@ Esci_SalCCG:
 		' is still reloaded after an error.
 		On Error GoTo errori1
         If IsNumeric(VEco1) Then
-            ' Dots become commas before the conversion to Double, which then expects a comma as
-            ' decimal separator. "12.5" is read as 12.5 only under such a culture.
-            VEco1 = Replace(VEco1, ".", ",")
+            ' Under a culture with a comma as decimal separator, dots become commas before the
+            ' conversion to Double, so "12.5" is read as 12.5.
+            If Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator = "," Then VEco1 = Replace(VEco1, ".", ",")
             Dim VEco2 As Double = VEco1
             VEco1 = VEco2
         End If
@@ -1274,7 +1275,7 @@ esci:
     End Sub
 
     Private Sub Datareg_Enter(eventSender As System.Object, eventArgs As System.EventArgs) Handles DataReg.Enter
-        If IsNt(DataReg) Then DataReg.Text = DateSerial(Year(F_DataEsercizio()), 12, 31)
+        If IsNt(DataReg.Text) Then DataReg.Text = DateSerial(Year(F_DataEsercizio()), 12, 31)
         With DataReg
             .Select(0, Len(.Text))
         End With
@@ -1298,6 +1299,7 @@ esci:
                     End With
 
                     DataReg.Focus()
+                    Exit Sub
                 Else
                     DataReg.Text = Val_Data
                     If Not ControllaDate(CDate(DataReg.Text), CDate(DataReg.Text), C_Progetto, 0) Then
