@@ -31,6 +31,7 @@ Friend Class ContiSpesoItalia
         TblInput = " select * from TabellaContiSpesoSede"
         TblInput = TblInput + " where"
         TblInput = TblInput + " idconto =" & C_Conto
+        On Error GoTo salvataggioErr
         With rrcd1
 
 
@@ -65,6 +66,10 @@ Friend Class ContiSpesoItalia
         Exit Sub
 salvataggioErr:
         ApriDbSede.Errore = True
+        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
         Exit Sub
         Resume
 
