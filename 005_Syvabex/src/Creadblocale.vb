@@ -214,9 +214,10 @@ Friend Class Creadblocale
 		lblStep3.Text = "Compatta............."
 		lblStep3.Refresh()
 		
-		' USE switches cn to the new database, so the shrink acts on it and not on head office.
+		' USE switches cn to the new database, so the shrink acts on it and not on head office, then back to Nome_Db.
 		sql = "USE [" & newDatabase & "]"
 		sql = sql & vbCrLf & " DBCC SHRINKDATABASE(N'" & newDatabase & "' )"
+		sql = sql & vbCrLf & " USE [" & Nome_Db & "]"
 		
 		cn.Execute(sql)
 		
@@ -455,7 +456,10 @@ End Sub
 
         If rrcd1.EOF Then
 
-            rrcd1.AddNew()
+            ' IdSede is an identity column, so row 1 is written with IDENTITY_INSERT and read again.
+            rrcd1.Close()
+            cn_Synchro.Execute("SET IDENTITY_INSERT elencosedi ON; INSERT INTO elencosedi (IdSede) VALUES (1); SET IDENTITY_INSERT elencosedi OFF")
+            rrcd1.Open("Select *  from  elencosedi where idsede=1", cn_Synchro, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         Else
 
@@ -511,7 +515,7 @@ End Sub
             .Open("Contatorepd", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If .EOF Then
 
-                rrcd1.Open("contatorepd", cnn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+                rrcd1.Open("contatorepd", cn_Synchro, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
                 If rrcd1.EOF Then
                     rrcd1.AddNew()
@@ -631,7 +635,7 @@ End Sub
         Exit Sub
 ' Shows the error, saves the SQL text and continues with the next statement.
 L0: 
-        MsgBox(Err.ToString)
+        MsgBox(Err.Description)
         SalvaInTxtComando(sql)
         Resume Next
 
