@@ -28,9 +28,9 @@ Friend Class CreadblocaleSede
         End If
     End Sub
     Private Sub Check2_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Check2.Click
-        ' If the open or update fails, the stored flag stays as it was while the checkbox keeps
-        ' its new state.
-        On Error Resume Next
+        ' If the open or update fails, the stored flag stays as it was and the checkbox is set
+        ' back to its previous state.
+        On Error GoTo ErrCheck2
         Dim Tabella As Recordset
         Dim TblInput As String
         If IsNt(Id_sede) Then
@@ -56,6 +56,19 @@ Friend Class CreadblocaleSede
             .Close()
         End With
         Tabella = Nothing
+        Exit Sub
+
+ErrCheck2:
+        MsgBox(Err.Description)
+        On Error Resume Next
+        Tabella.CancelUpdate()
+        Tabella.Close()
+        Tabella = Nothing
+        If Check2.CheckState = System.Windows.Forms.CheckState.Checked Then
+            Check2.CheckState = System.Windows.Forms.CheckState.Unchecked
+        Else
+            Check2.CheckState = System.Windows.Forms.CheckState.Checked
+        End If
 
     End Sub
 	Private Sub Command1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command1.Click
@@ -276,6 +289,7 @@ Friend Class CreadblocaleSede
     End Sub
 
     Private Sub CheckBox1_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox1.CheckedChanged
+        If Id_Sede_Aperta > 1 Then Exit Sub
         Ridimensiona()
     End Sub
 
