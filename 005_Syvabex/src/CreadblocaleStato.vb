@@ -13,28 +13,31 @@ Partial Friend Class CreadblocaleStato
         If Check1.CheckState = 1 Then I_NonExportBuste = True
     End Sub
     Private Sub Check2_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Check2.Click
-        On Error Resume Next
+        On Error GoTo ErroreCheck2
         If IsNothing.IsNt(Id_Stato) Then Exit Sub
 
         Dim a
 
         If Check2.CheckState = 1 Then
             sql = "INSERT INTO  ElencoSediBilanci (Id,Flag) SELECT IdSede, " & "1" & " from elencosedi where IdStato = " & Id_Stato
-            sql = sql & " where not exists (select idSede from ElencoSediBilanci E where idSede = ElencoSediBilanci.idsede)"
+            sql = sql & " and not exists (select E.Id from ElencoSediBilanci E where E.Id = elencosedi.IdSede)"
             cn.Execute(sql, a, 128)
         Else
             sql = "DELETE FROM  ElencoSediBilanci "
-            sql = sql & " where exists (select idSede from ElencoSedi E where idSede = ElencoSediBilanci.idsede and  where IdStato = " & Id_Stato & ")"
+            sql = sql & " where exists (select idSede from ElencoSedi E where idSede = ElencoSediBilanci.Id and IdStato = " & Id_Stato & ")"
             cn.Execute(sql, a, 128)
         End If
 
+        Exit Sub
+ErroreCheck2:
+        MsgBox(Err.Description)
     End Sub
 
     Private Sub Command1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command1.Click
 
         If IsNothing.IsNt(Idsede.Text) Then Exit Sub
         ' Id 1 is never accepted; the grid query and the grid click apply the same rule.
-        If CDbl(Idsede.Text) < 2 Then Exit Sub
+        If Not IsNumeric(Idsede.Text) OrElse CDbl(Idsede.Text) < 2 Then Exit Sub
 
         Id_sede = CDbl(Idsede.Text)
 
