@@ -258,13 +258,14 @@ Partial Module ExpTabelle1_14
         Ssql = Ssql & vbCrLf & " or "
 
         ' Also takes any slip whose transaction number has a partitadoppia entry under the slip's
-        ' own IdSedeLocale. The second parenthesis closes the outer group.
+        ' own IdSedeLocale, when that office is C_Sede. The second parenthesis closes the outer group.
         Ssql = Ssql & vbCrLf & "  EXISTS"
         Ssql = Ssql & vbCrLf & "   (SELECT     pp.NumeroTransazione"
         Ssql = Ssql & vbCrLf & "       FROM  [" & ApriDbSede.Nome_Db & "].[dbo].[partitadoppia] AS pp "
         Ssql = Ssql & vbCrLf & "       WHERE      "
         Ssql = Ssql & vbCrLf & "       (pp.NumeroTransazione = [" & ApriDbSede.Nome_Db & "].[dbo].[Bustetesta].NumeroTransazione) "
         Ssql = Ssql & vbCrLf & "       AND (pp.IdSede = [" & ApriDbSede.Nome_Db & "].[dbo].[bustetesta].IdSedelocale) "
+        Ssql = Ssql & vbCrLf & "       AND (pp.IdSede = " & C_Sede & ") "
         Ssql = Ssql & vbCrLf & " ))"
 
 
