@@ -597,7 +597,7 @@ Partial Module ExpTabelle1_14
         End If
 
         ' These three deletes run before the branch rows are copied in below. They only touch rows
-        ' already in the head-office table; the rows copied next are not filtered this way.
+        ' already in the head-office table; the rows copied next are filtered the same way.
         Ssql = ""
         Ssql = Ssql + vbCrLf + " DELETE "
         Ssql = Ssql + vbCrLf + " " & "from [" & Nome_Database & "].[dbo].[contattiRaggruppa]"
@@ -629,9 +629,10 @@ Partial Module ExpTabelle1_14
         Ssql = Ssql + vbCrLf + " Select"
         Ssql = Ssql + vbCrLf + " idCancella"
         Ssql = Ssql + vbCrLf + " ,IdNuovo"
-        ' Every branch row is copied, with no filter and no check against pairs already in the
-        ' head-office table.
+        ' Branch rows are copied with the same conditions as the deletes above, and no check
+        ' against pairs already in the head-office table.
         Ssql = Ssql + vbCrLf + " from [" & ApriDbSede.Nome_Db & "].[dbo].[contattiRaggruppa]"
+        Ssql = Ssql + vbCrLf + "where IdNuovo>0 And (idCancella Is null Or (idCancella<>IdNuovo And idCancella<>0))"
 
         Call ImportaInHq1.CreaEseguiSpExport(Ssql)
 
