@@ -64,7 +64,7 @@ Partial Module ExpTabelle1_14
         ' The outer column is written with its full three-part name so it binds to the source row.
         ' An unqualified IDFornitore would bind to Contatti itself, and the test would pass for
         ' every row whenever Contatti is not empty.
-        Ssql = Ssql & vbCrLf & " IDFornitore = [" & Replace(Nome_Db, "]", "]]") & "].[dbo].[ClientiCrediti].IDFornitore"
+        Ssql = Ssql & vbCrLf & " IDContatto = [" & Replace(Nome_Db, "]", "]]") & "].[dbo].[ClientiCrediti].IDFornitore"
         Ssql = Ssql & vbCrLf & ")"
 
         ' The whole INSERT ... SELECT is passed as one string, so a syntax or constraint error
@@ -462,10 +462,10 @@ errExport_ClientiImpegniSpesi:
 
         Ssql = Ssql & vbCrLf & " from [" & Replace(Nome_Db, "]", "]]") & "].[dbo].[ClientiIncassi]"
         Ssql = Ssql & vbCrLf & " where "
-        Ssql = Ssql & vbCrLf & " Exists ( Select IdScadenziario  "
+        Ssql = Ssql & vbCrLf & " Exists ( Select IdDebito  "
         Ssql = Ssql & vbCrLf & " from [" & Replace(Nome_Database, "]", "]]") & "].[dbo].[ClientiCrediti]"
         Ssql = Ssql & vbCrLf & " where "
-        Ssql = Ssql & vbCrLf & " IdScadenziario = [" & Replace(Nome_Db, "]", "]]") & "].[dbo].[ClientiIncassi].IDFornitore"
+        Ssql = Ssql & vbCrLf & " IdDebito = [" & Replace(Nome_Db, "]", "]]") & "].[dbo].[ClientiIncassi].IdDebito"
         Ssql = Ssql & vbCrLf & ")"
 
         CreaEseguiSpExport(Ssql)
