@@ -621,7 +621,7 @@ err_Export_Riba:
 
         Ssql = Ssql & vbCrLf & " from [" & ApriDbSede.Nome_Db & "].[dbo].[OrdineDettaglio]"
 
-        Ssql = Ssql & vbCrLf & " where "
+        Ssql = Ssql & vbCrLf & " where 1 = 1 "
 
 
         If ExportField = True Then
