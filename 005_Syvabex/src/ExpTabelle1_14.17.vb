@@ -85,7 +85,7 @@ Partial Module ExpTabelle1_14
         Ssql = Ssql & vbCrLf & " ,ScontoCliente"
 
         Ssql = Ssql & vbCrLf & " from " & "[" & ApriDbSede.Nome_Db & "]" & ".[dbo].[ordineIntestazione]"
-        Ssql = Ssql & vbCrLf & " where "
+        Ssql = Ssql & vbCrLf & " where 1 = 1 "
         If ExportField = True Then
             Ssql = Ssql & vbCrLf & "" & ""
         Else
@@ -149,7 +149,7 @@ Gest_Err:
         Ssql = Ssql & vbCrLf & " ,idGruppo"
 
         Ssql = Ssql & vbCrLf & " from " & "[" & ApriDbSede.Nome_Db & "]" & ".[dbo].[OrdinePiede]"
-        Ssql = Ssql & vbCrLf & " where "
+        Ssql = Ssql & vbCrLf & " where 1 = 1 "
         If ExportField = True Then
             Ssql = Ssql & vbCrLf & "" & ""
         Else
@@ -565,6 +565,7 @@ Gest_Err:
 Errori_Insert:
             SalvaInTxtComando(Ssql)
             Export_partitadoppiaMancante(Nome_Database, i)
+            Resume Prosegui
 Prosegui:
         Next
         Close_rrcd()
