@@ -246,9 +246,9 @@ nuovo:
                     Stringa = Stringa & vbCrLf & " (A.IdStato = " &
                                           Id_Stato & ") "
                     Stringa = Stringa & vbCrLf & "AND ("
-                    Stringa = Stringa & vbCrLf & "[" & Nome_Db & "].[dbo].[partitadoppia].[IdSede] = A.idsede)"
-                    Stringa = Stringa & vbCrLf & " OR [" & Nome_Db & "].[dbo].[partitadoppia].[IdSedeAmm] = A.idsede)"
-                    Stringa = Stringa & vbCrLf & " OR [" & Nome_Db & "].[dbo].[partitadoppia].[IdSedecompetenza] = A.idsede)"
+                    Stringa = Stringa & vbCrLf & "[" & Nome_Db & "].[dbo].[partitadoppia].[IdSede] = A.idsede"
+                    Stringa = Stringa & vbCrLf & " OR [" & Nome_Db & "].[dbo].[partitadoppia].[IdSedeAmm] = A.idsede"
+                    Stringa = Stringa & vbCrLf & " OR [" & Nome_Db & "].[dbo].[partitadoppia].[IdSedecompetenza] = A.idsede"
                     Stringa = Stringa & vbCrLf & " OR [" & Nome_Db & "].[dbo].[partitadoppia].[IdSedeLocale] = A.idsede)"
                     Stringa = Stringa & vbCrLf & ")"
                     Ssql = Ssql & Stringa
@@ -370,6 +370,9 @@ uno:
         ' A one-month block is tried four times in all (m = 1, 2 and 3 resume the loop). The
         ' fourth failure switches to the row-by-row copy from dal_data to al_data.
         If m < 4 Then Resume nuovo
+        Resume lenta
+lenta:
+        On Error GoTo errorHandler
         ' The slow copy writes through cn1, opened on StringaSynchro, while the rows are read
         ' through cn.
         cn1.Open(StringaSynchro)
@@ -392,9 +395,9 @@ uno:
                 Stringa = Stringa & vbCrLf & " (A.IdStato = " &
                                   Id_Stato & ") "
                 Stringa = Stringa & vbCrLf & "AND ("
-                Stringa = Stringa & vbCrLf & "[" & Nome_Db & "].[dbo].[partitadoppia].[IdSede] = A.idsede)"
-                Stringa = Stringa & vbCrLf & " OR [" & Nome_Db & "].[dbo].[partitadoppia].[IdSedeAmm] = A.idsede)"
-                Stringa = Stringa & vbCrLf & " OR [" & Nome_Db & "].[dbo].[partitadoppia].[IdSedecompetenza] = A.idsede)"
+                Stringa = Stringa & vbCrLf & "[" & Nome_Db & "].[dbo].[partitadoppia].[IdSede] = A.idsede"
+                Stringa = Stringa & vbCrLf & " OR [" & Nome_Db & "].[dbo].[partitadoppia].[IdSedeAmm] = A.idsede"
+                Stringa = Stringa & vbCrLf & " OR [" & Nome_Db & "].[dbo].[partitadoppia].[IdSedecompetenza] = A.idsede"
                 Stringa = Stringa & vbCrLf & " OR [" & Nome_Db & "].[dbo].[partitadoppia].[IdSedeLocale] = A.idsede)"
                 Stringa = Stringa & vbCrLf & ")"
                 Ssql = Ssql & Stringa
@@ -429,6 +432,11 @@ uno:
         Ssql = Ssql & vbCrLf & "       AND (pp.IdSede = [" & Nome_Db & "].[dbo].[partitadoppia].IdSede) "
         Ssql = Ssql & vbCrLf & "       AND (bb.IDSede= " & C_Sede & ")"
         Ssql = Ssql & vbCrLf & " ))"
+        Ssql = Ssql & vbCrLf & " and NOT (exists "
+        Ssql = Ssql & vbCrLf & " (select comodoautonumbersede "
+        Ssql = Ssql & vbCrLf & " from [" & Nome_Database & "].[dbo].[partitadoppia] P"
+        Ssql = Ssql & vbCrLf & " where  "
+        Ssql = Ssql & vbCrLf & " comodoautonumbersede= [" & Nome_Db & "].[dbo].[partitadoppia].comodoautonumbersede))"
         If I_NonExportBuste = True Then
             Ssql = Ssql & vbCrLf & " AND NOT EXISTS"
             Ssql = Ssql & vbCrLf & "   (SELECT     pp.NumeroTransazione"
@@ -575,8 +583,8 @@ start_:
         End With
 
         cn1.Close()
-        ' Resume leaves error handling and ends the sub through fine.
-        Resume fine
+        ' Ends the sub through fine.
+        GoTo fine
 riprendi:
         ' Resume, not GoTo, is what leaves the error handler. Jumping back with GoTo would keep
         ' the handler active, and the next error in the loop could not be trapped.
