@@ -423,7 +423,7 @@ ERRORExport_partitadoppiaRipartizioni:
         Ssql = Ssql & vbCrLf & " ,idConto"
         Ssql = Ssql & vbCrLf & " ,idProgetto"
         Ssql = Ssql & vbCrLf & " from [" & Nome_Db & "].[dbo].[PAut]"
-        Ssql = Ssql & vbCrLf & " where "
+        Ssql = Ssql & vbCrLf & " where 1=1 "
         If ExportField = True Then
             Ssql = Ssql & vbCrLf & ""
         ElseIf ExportBranch = True Then
@@ -490,7 +490,7 @@ ERRORExport_PAut:
         Ssql = Ssql & vbCrLf & " ,idConto"
         Ssql = Ssql & vbCrLf & " ,idProgetto"
         Ssql = Ssql & vbCrLf & " from [" & Nome_Db & "].[dbo].[PAutLiquidity]"
-        Ssql = Ssql & vbCrLf & " where "
+        Ssql = Ssql & vbCrLf & " where 1=1 "
         If ExportField = True Then
             Ssql = Ssql & vbCrLf & ""
         ElseIf ExportBranch = True Then
@@ -550,7 +550,7 @@ ERRORExport_PAutLiquidity:
         Ssql = Ssql & vbCrLf & " ,idConto"
         Ssql = Ssql & vbCrLf & " ,idProgetto"
         Ssql = Ssql & vbCrLf & " from [" & Nome_Db & "].[dbo].[PAutPendingPayments]"
-        Ssql = Ssql & vbCrLf & " where "
+        Ssql = Ssql & vbCrLf & " where 1=1 "
         If ExportField = True Then
             Ssql = Ssql & vbCrLf & ""
         ElseIf ExportBranch = True Then
@@ -610,7 +610,7 @@ ERRORExport_PAutPendingPayments:
         Ssql = Ssql & vbCrLf & " ,idProgetto"
         Ssql = Ssql & vbCrLf & " ,Scegli"
         Ssql = Ssql & vbCrLf & " from [" & Nome_Db & "].[dbo].[PAutRequests]"
-        Ssql = Ssql & vbCrLf & " where "
+        Ssql = Ssql & vbCrLf & " where 1=1 "
         If ExportField = True Then
             Ssql = Ssql & vbCrLf & ""
         ElseIf ExportBranch = True Then
@@ -649,7 +649,7 @@ ERRORExport_PAutRequests:
         Ssql = Ssql & vbCrLf & " ,ComodoAutoNumberSede"
         Ssql = Ssql & vbCrLf & " ,iddipendenza"
         Ssql = Ssql & vbCrLf & " from [" & Nome_Db & "].[dbo].[PDoppiaDipendenze]"
-        Ssql = Ssql & vbCrLf & " where "
+        Ssql = Ssql & vbCrLf & " where 1=1 "
         If ExportField = True Then
             Ssql = Ssql & vbCrLf & ""
         ElseIf ExportBranch = True Then
