@@ -181,7 +181,7 @@ Errore:
         Ssql = Ssql & vbCrLf & " ,IdAutonumberOrigine"
         Ssql = Ssql & vbCrLf & " ,tabellaorigine"
         Ssql = Ssql & vbCrLf & " from [" & Replace(ApriDbSede.Nome_Db, "]", "]]") & "].[dbo].[ProventiRicavi]"
-        Ssql = Ssql & vbCrLf & " where "
+        Ssql = Ssql & vbCrLf & " where 1 = 1 "
         If ExportField = True Then
             Ssql = Ssql & vbCrLf & ""
         Else
@@ -231,7 +231,7 @@ Errore:
         Ssql = Ssql & vbCrLf & " ,ComodoAutoNumberSede"
         Ssql = Ssql & vbCrLf & " ,idSedeLocale"
         Ssql = Ssql & vbCrLf & " from [" & Replace(ApriDbSede.Nome_Db, "]", "]]") & "].[dbo].[Risorse]"
-        Ssql = Ssql & vbCrLf & " where "
+        Ssql = Ssql & vbCrLf & " where 1 = 1 "
         If ExportField = True Then
             Ssql = Ssql & vbCrLf & ""
         Else
