@@ -16,7 +16,7 @@ Partial Module ExpTabelle1_14
         ' statement. One failed query therefore does not stop the remaining passes.
         On Error GoTo Err_
         'creo la stringa delle dipendenze delle sedi esportate
-        Stringa = "select idconto from contidipendenze where"
+        Stringa = "select idconto from contidipendenze where ("
         ' The probe always includes office 1 alongside C_Sede.
         Stringa = Stringa & " idsede = 1 or idsede = " & C_Sede
         ' The fragment is appended after a line break with no OR or AND, so StringaSedeExport must
@@ -34,7 +34,7 @@ Partial Module ExpTabelle1_14
 
         ' Only project 10000001 accounts are considered; the same project filter is repeated in
         ' both INSERT branches.
-        sql = "Select * from Conti Where idprogetto=10000001 and exists ( " & Stringa & " and idconto = conti.idconto)"
+        sql = "Select * from Conti Where idprogetto=10000001 and exists ( " & Stringa & ") and idconto = conti.idconto)"
         ' rrcd0 may already be closed. Only this Close runs with errors ignored, then the normal
         ' handler is restored.
         On Error Resume Next
