@@ -266,9 +266,9 @@ Errore:
 
         Ssql = Ssql & vbCrLf & " from [" & Nome_Db & "].[dbo].[Acquisti]"
         Ssql = Ssql & vbCrLf & " where "
-        ' C_Sede is a Double joined straight into the SQL text. For example, 12 produces " idsede
+        ' C_Sede is a Double joined straight into the SQL text. For example, 12 produces " ( idsede
         ' = 12".
-        Ssql = Ssql & vbCrLf & " idsede = " & C_Sede
+        Ssql = Ssql & vbCrLf & " ( idsede = " & C_Sede
         ' The flags are checked in a fixed order: ExportField, then ExportBranch, ExportCountry
         ' and ExportArea. The first one that is True decides the extra OR terms, and the later
         ' flags are ignored. If none is True, the last branch applies the branch match plus the
@@ -358,6 +358,7 @@ Errore:
 
             End If
         End If
+        Ssql = Ssql & vbCrLf & " )"
         ' The date clause is added only when F_BilancioNo returns True for this branch.
         If F_BilancioNo(C_Sede) = True Then
             ' The comparison is strictly greater than, so a purchase dated on the balance date
@@ -634,7 +635,7 @@ Errore:
         Ssql = Ssql & vbCrLf & " Exists ( select idconto  "
         Ssql = Ssql & vbCrLf & " from [" & Nome_Database & "].[dbo].[Conti]"
         Ssql = Ssql & vbCrLf & " where "
-        Ssql = Ssql & vbCrLf & " idconto = [" & Nome_Database & "].[dbo].[Conti].idconto"
+        Ssql = Ssql & vbCrLf & " idconto = [" & Nome_Db & "].[dbo].[AreaBilOng].idconto"
         Ssql = Ssql & vbCrLf & ")"
 
         ' If this insert fails, Resume Next continues with the orphan delete below, so the delete
