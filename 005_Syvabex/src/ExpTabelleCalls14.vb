@@ -586,11 +586,12 @@ Gen:
                     Err.Clear()
                     Dim Tdestination As String = ""
 
-                    ' From here On Error Resume Next stays in force for the rest of the procedure,
+                    ' From here On Error GoTo L0 stays in force for the rest of the procedure,
                     ' including later projects. Any failing UPDATE, the INSERT or a MoveNext is
-                    ' skipped silently and never reaches the L0 message box. A budget table that
-                    ' lacks one of the columns below fails only that one statement.
-                    On Error Resume Next
+                    ' shown by the L0 message box and execution resumes with the next statement.
+                    ' A budget table that lacks one of the columns below fails only that one
+                    ' statement.
+                    On Error GoTo L0
                     ' These updates change the source table in Nome_Db itself, not the copy.
                     ' INSERT ... SELECT copies values unchanged, so zeroing the NULLs first means
                     ' the target receives 0 instead of NULL in every amount, quota and revision
