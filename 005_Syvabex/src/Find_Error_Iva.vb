@@ -59,10 +59,11 @@ Inherits System.Windows.Forms.Form
                     ' Cleared again because CreaTemp was called a second time just above.
                     EseguiSqlComm("delete  from " & NomeTemp)
 
-                    ' From here every error is ignored. The ALTER TABLE fails once idsedeamm
-                    ' already exists, and execution carries on to the copy.
+                    ' The ALTER TABLE fails once idsedeamm already exists; that error is ignored
+                    ' and execution carries on to the copy.
                     On Error Resume Next
                     EseguiSqlComm("alter table  " & NomeTemp & " add idsedeamm int null")
+                    On Error GoTo ErroreCopia
                     Dim OKEn As Double = 0
                     ' The version result picks which pair of amount columns is copied:
                     ' DValuta/AValuta in one branch, EuroDepositi/EuroPrelievi in the other.
@@ -225,6 +226,7 @@ Inherits System.Windows.Forms.Form
                     EseguiSqlComm(TblInput)
                     TblInput = "update  " & NomeTemp & " set eurodepositi = 0 where traiva = " & Tipo_IvaPD()
                     EseguiSqlComm(TblInput)
+                    On Error Resume Next
                     Close_rrcd()
 
                     ' Reset so the second F_Version call receives the same input as the first,
@@ -245,6 +247,11 @@ Inherits System.Windows.Forms.Form
             End If
             Me.Cursor = Cursors.Default
         End If
+        Exit Sub
+
+ErroreCopia:
+        Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation)
 
     End Sub
 	
