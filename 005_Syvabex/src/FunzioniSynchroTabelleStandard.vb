@@ -142,16 +142,14 @@ Module FunzioniSynchroTabelleStandard
             cn_Synchro.Execute("UPDATE Progetti SET IdWhat = 5 where IdValutaReport > 1001 and not exists(Select idProgetto from CambiFissi where idProgetto =progetti.id) AND NOT Id = 10000001")
             'PROGETTI CON DOLLARO FISSO NELLE CONVERSIONI EURO
             cn_Synchro.Execute("UPDATE PROGETTI Set IdWhat = 7 where IdValutaReport > 1001 AND EXISTS (SELECT IdProgetto From CambiFissi CF where idProgetto=Progetti.id and IdValutaReport= Progetti.IdValutareport) AND (IdWhat =0 or IdWhat IS NULL) AND NOT Id = 10000001")
-            ' This is the statement above without the currency and excluded-id conditions. Any
-            ' project with a CambiFissi row for its own report currency and no IdWhat yet gets 7,
-            ' and that includes Id 10000001.
-            cn_Synchro.Execute("UPDATE PROGETTI Set IdWhat = 7 where  EXISTS (SELECT IdProgetto From CambiFissi CF where idProgetto=Progetti.id and IdValutaReport= Progetti.IdValutareport) AND (IdWhat =0 or IdWhat IS NULL)")
+            ' This repeats the statement above with the same currency and excluded-id conditions,
+            ' so euro projects and Id 10000001 are not given 7 here.
+            cn_Synchro.Execute("UPDATE PROGETTI Set IdWhat = 7 where  EXISTS (SELECT IdProgetto From CambiFissi CF where idProgetto=Progetti.id and IdValutaReport= Progetti.IdValutareport) AND (IdWhat =0 or IdWhat IS NULL) AND IdValutaReport > 1001 AND NOT Id = 10000001")
             'PROGETTI NON EURO CON TASSO A FORFAIT
             cn_Synchro.Execute("UPDATE PROGETTI Set IdWhat = 5 where IdValutaReport > 1001 AND NOT EXISTS (SELECT IdProgetto From CambiFissi CF where idProgetto=Progetti.id and IdValutaReport= Progetti.IdValutareport) AND (IdWhat =0 or IdWhat IS NULL) AND NOT Id = 10000001")
             cn_Synchro.Execute("UPDATE PROGETTI Set IdWhat = 1 where IdValutaReport =1001 AND EXISTS (SELECT IdProgetto From Cambi CF where idProgetto=Progetti.id) AND (IdWhat =0 or IdWhat IS NULL) and not IdWhat = 7 and not IdWhat = 1 AND NOT Id = 10000001")
-            ' This runs after the broader statement that assigns 7. It reaches Id 10000001 only if
-            ' that statement left the row at 0 or null, that is, when the project has no
-            ' CambiFissi row for its report currency.
+            ' This runs after the statements that assign 7, which exclude Id 10000001. It reaches
+            ' that project whenever its IdWhat is still 0 or null.
             cn_Synchro.Execute("UPDATE PROGETTI Set IdWhat = 1, UseDDoc=1 where Id = 10000001 AND (IdWhat =0 or IdWhat IS NULL)")
         End If
 
@@ -276,13 +274,13 @@ Module FunzioniSynchroTabelleStandard
 
         cn_Synchro.Execute("Delete from valute where id is null ")
 
-        ' This deletes every row of a duplicated (NomeTabella, budgetitem) pair and keeps none of
-        ' them. For example, two rows both holding OrdineBilancio and the same budgetitem have a
-        ' count of 2, so both go. Rows with a null budgetitem never match themselves in the
+        ' This deletes every row of a duplicated (NomeTabella, budgetitem) pair except the one with
+        ' the lowest Id. For example, of two rows both holding OrdineBilancio and the same
+        ' budgetitem, the one with the higher Id goes. Rows with a null budgetitem never match in the
         ' subquery, and they were already removed above.
         sql = "delete FROM  dizionario WHERE  ((SELECT        COUNT(Id) AS Expr1"
         sql = sql & vbCrLf & " FROM  dizionario AS D"
-        sql = sql & vbCrLf & "  WHERE   (NomeTabella = Dizionario.NomeTabella) AND (budgetitem =  dizionario.budgetitem)) > 1)"
+        sql = sql & vbCrLf & "  WHERE   (NomeTabella = Dizionario.NomeTabella) AND (budgetitem =  dizionario.budgetitem) AND (Id < dizionario.Id)) > 0)"
         cn_Synchro.Execute(sql)
 
 

@@ -211,13 +211,13 @@ Module funzioniSynchroTabelleStandard
 
         cn_Synchro.Execute("Delete from valute where id is null ")
 
-        ' Removes every row whose NomeTabella and budgetitem pair occurs more than once, and keeps
-        ' no copy. Two rows with the same table and item are both deleted, while a pair that
-        ' occurs once stays. Rows with NULL in either column never match the equality test, so
-        ' they are never deleted here.
+        ' Removes every row whose NomeTabella and budgetitem pair occurs more than once, except the
+        ' one with the lowest Id. Of two rows with the same table and item, the one with the higher
+        ' Id goes, while a pair that occurs once stays. Rows with NULL in either column never match
+        ' the equality test, so they are never deleted here.
         sql = "delete FROM  dizionario WHERE  ((SELECT        COUNT(Id) AS Expr1"
         sql = sql & vbCrLf & " FROM  dizionario AS D"
-        sql = sql & vbCrLf & "  WHERE   (NomeTabella = Dizionario.NomeTabella) AND (budgetitem =  dizionario.budgetitem)) > 1)"
+        sql = sql & vbCrLf & "  WHERE   (NomeTabella = Dizionario.NomeTabella) AND (budgetitem =  dizionario.budgetitem) AND (Id < dizionario.Id)) > 0)"
         cn_Synchro.Execute(sql)
 
 
