@@ -6,13 +6,12 @@ Module GestioneAccess
 	''' preview.
 	''' </summary>
 	Public Sub AccessReport(ByRef FileMDB As String, ByRef NomeReport As String, ByRef Modalità As Short)
-		' Errors such as a missing file or an unknown report are skipped silently, so the caller
-		' gets no failure signal.
-		On Error Resume Next
+		' Errors such as a missing file or an unknown report are shown in a message box.
+		On Error GoTo SbagliatoAncheQui
 
         Dim OAccess As New Microsoft.Office.Interop.Access.Application
 
-		On Error Resume Next
+		On Error GoTo SbagliatoAncheQui
         OAccess = CreateObject("Access.Application")
 		OAccess.OpenCurrentDatabase(FileMDB, False)
 		OAccess.Visible = True
@@ -30,9 +29,9 @@ SbagliatoAncheQui:
 	''' Like AccessReport, but Modalità is passed as the AcView, so the caller chooses the view.
 	''' </summary>
 	Public Sub AccessReportFatture(ByRef FileMDB As String, ByRef NomeReport As String, ByRef Modalità As Short)
-		On Error Resume Next
+		On Error GoTo SbagliatoAncheQui
 
-		On Error Resume Next
+		On Error GoTo SbagliatoAncheQui
 
         Dim OAccess As New Microsoft.Office.Interop.Access.Application
 
