@@ -8,10 +8,10 @@ Partial Public Class ImportaFEIVA_ACQ
     ''' </summary>
     Private Sub RidimensionaRipartisci()
 
-        ' With On Error Resume Next, any failing step is skipped silently and the method carries
-        ' on. This covers everything from the query to a missing column, so errors here never
-        ' reach the user.
-        On Error Resume Next
+        ' Any failing step from the query to the binding jumps to ErroreCaricamento, which shows
+        ' the error to the user. The column layout further down still skips failing steps
+        ' silently.
+        On Error GoTo ErroreCaricamento
 
         ' Nothing is listed unless both an office and a registration number are set.
         If IsNothing.IsNt(Identificasede.Id_SedeGlobale) Then Exit Sub
@@ -72,7 +72,7 @@ Partial Public Class ImportaFEIVA_ACQ
 
         End If
 
-        ' Like the F12 key, this affects only rows added after this point.
+        ' Unlike the F12 key, this affects only rows added after this point.
         DataGrid6.RowTemplate.Height = 19
 
 
@@ -131,6 +131,9 @@ Partial Public Class ImportaFEIVA_ACQ
         On Error Resume Next
         DataGrid6.Rows(0).Selected = False
 
+        Exit Sub
+ErroreCaricamento:
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation)
 
     End Sub
 
@@ -142,9 +145,12 @@ Partial Public Class ImportaFEIVA_ACQ
         If DataGrid6 Is Nothing Then Exit Sub
 
         If eventArgs.KeyCode = Keys.F12 Then
-            ' RowTemplate only shapes rows created afterwards; rows already in the grid keep their
-            ' height.
+            ' RowTemplate only shapes rows created afterwards, so rows already in the grid are
+            ' resized one by one.
             DataGrid6.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid6.Rows
+                r.Height = 19
+            Next
         Else
 
         End If

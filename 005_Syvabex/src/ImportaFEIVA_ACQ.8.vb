@@ -55,9 +55,12 @@ Partial Public Class ImportaFEIVA_ACQ
         On Error Resume Next
         If DataGrid4 Is Nothing Then Exit Sub
         If eventArgs.KeyCode = Keys.F12 Then
-            ' RowTemplate only affects rows created afterwards, so existing rows keep their height
-            ' until the grid is reloaded.
+            ' RowTemplate only affects rows created afterwards, so rows already in the grid are
+            ' resized one by one.
             DataGrid4.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid4.Rows
+                r.Height = 19
+            Next
         Else
         End If
     End Sub
