@@ -227,14 +227,15 @@ Partial Friend Class I_Iva
                 Europrelievi.Text = "0,00"
             End If
 
-            ' From here on a failing statement is skipped rather than raised, so the save
-            ' sequence, cursor reset and refocus still run in turn.
+            ' A failing amount check below is skipped rather than raised; errors while saving
+            ' are raised as on the withdrawal side.
             On Error Resume Next
             ' A save happens only when one of the deposit amounts is positive; otherwise entry
             ' moves to the euro withdrawal field.
             If CDbl(Eurodepositi.Text) > 0 Or CDbl(ImportoDepositi.Text) > 0 Then
                 ' Errore is cleared before saving so that Prepara_inserimento runs only if it is
                 ' still False after the save and both recalculations.
+                On Error GoTo 0
                 Errore = False
                 Salvataggio()
                 CalcolaContropartite()
