@@ -317,6 +317,7 @@ Partial Friend Class I_Iva
         'apre una tabella che verra utilizzata nel controllo if per compilare il documento
         TblInput = " select UltimaDataAcquisti,UltimaDataAcquistir, UltimaDatavendite, UltimaDatavenditer from ivasezionale where id = " & Sezionale_Iva
         rrcd0.Open(TblInput, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic, -1)
+        Try
 
 
         'controlla se dentro la variabile c'e un valore di tipo A(acquisto) o AR(acquisto razionalizzazioni)
@@ -355,7 +356,9 @@ Partial Friend Class I_Iva
 
         End If
 
-        rrcd0.Close()
+        Finally
+            rrcd0.Close()
+        End Try
     End Sub
 
     Private Sub VisualizzaTrattamentoIva()
