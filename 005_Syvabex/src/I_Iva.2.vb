@@ -59,8 +59,8 @@ Partial Friend Class I_Iva
             MsgBox(S_WrongBalance)
             Exit Sub
         Else
-            Va = CDec(saldo.Text)
-            Va1 = CDec(saldoeuro.Text)
+            If IsNumeric(saldo.Text) Then Va = CDec(saldo.Text)
+            If IsNumeric(saldoeuro.Text) Then Va1 = CDec(saldoeuro.Text)
             ' From here until the On Error Resume Next below, a runtime error shows its message at
             ' L1 and execution goes on with the next statement. The two CDec calls above are not
             ' covered by this handler.
@@ -249,6 +249,11 @@ L1:
         d0 = Command01.ExecuteReader()
         Elenco.Load(d0)
         Command01.Dispose()
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Cs_close(cs, Command01)
+            Exit Sub
+        End If
         DataGrid2.InitializeLifetimeService()
         Dim tbs2 As BindingSource
         tbs2 = New BindingSource(Elenco, Nothing)
