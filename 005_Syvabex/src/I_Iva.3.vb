@@ -41,7 +41,7 @@ Partial Class I_Iva
             DataGrid2.BeginEdit(True)
         ElseIf Ctl Like "numerofatturaacquisto" Then
             DataGrid2.BeginEdit(True)
-        ElseIf Ctl Like "datafattura" Then
+        ElseIf LCase(Ctl) Like "datafattura" Then
             DataGrid2.BeginEdit(True)
         ElseIf Ctl Like "NrRes" Then
             DataGrid2.BeginEdit(True)
