@@ -89,9 +89,9 @@ Partial Friend Class I_Iva
         If Not (IsDBNull(DataGrid2.Rows(PosDgv1).Cells(NomeColonna).Value)) Then
 
             ValoreInserito = DataGrid2.Rows(PosDgv1).Cells(NomeColonna).Value
-            ' Numeric text is round-tripped through Double so it is stored in one form, e.g. "007"
-            ' becomes "7".
-            If IsNumeric(ValoreInserito) Then
+            ' Numeric text in value columns is round-tripped through Double so it is stored in one
+            ' form, e.g. "007" becomes "7"; reference and number columns keep the text as entered.
+            If IsNumeric(ValoreInserito) And Not (LCase(NomeColonna) Like "ref_nr" Or LCase(NomeColonna) Like "numerofatturaacquisto" Or LCase(NomeColonna) Like "nrres" Or LCase(NomeColonna) Like "nrpr" Or LCase(NomeColonna) Like "description") Then
                 k = ValoreInserito
                 ValoreInserito = k
             End If
@@ -197,7 +197,7 @@ Partial Friend Class I_Iva
         End If
 
 
-        If NomeColonna Like "Datareport" Or NomeColonna Like "DataFattura" Then
+        If LCase(NomeColonna) Like "datareport" Or NomeColonna Like "DataFattura" Then
 
             If IsDBNull(DataGrid2.Rows(PosDgv1).Cells(NomeColonna).Value) Then
                 DataGrid2.Rows(PosDgv1).Cells(NomeColonna).Value = SalvaValore
@@ -283,7 +283,7 @@ Partial Friend Class I_Iva
                 SalvaValore = ""
                 Exit Sub
             End If
-            If NomeColonna Like "Datareport" Then
+            If LCase(NomeColonna) Like "datareport" Then
                 Val_Data = SalvaDatareport
                 Data_report.Text = ValoreInserito
                 With rrcd1
@@ -298,9 +298,8 @@ Partial Friend Class I_Iva
             End If
 
         End If
-        ' From here on, errors in the writes below are ignored and execution still reaches
-        ' Ridimensiona.
-        On Error Resume Next
+        ' From here on, an error in the writes below reverts the cell and skips the rest.
+        On Error GoTo ErroreScrittura
         If NomeColonna Like "Description" Then
             Dim DescrMV As String
 
@@ -354,7 +353,7 @@ Partial Friend Class I_Iva
             End With
         End If
 
-        If NomeColonna Like "NumeroFatturaAcquisto" Then
+        If LCase(NomeColonna) Like "numerofatturaacquisto" Then
 
             Dim SalvaRefNr As String
             SalvaRefNr = Trim(Strings.Left(ValoreInserito, 15))
@@ -414,7 +413,7 @@ Partial Friend Class I_Iva
 
             ' The value goes into the SQL unquoted, so only numeric input is written.
             If IsNumeric(ValoreInserito) Then
-                sql = " UPDATE " & NomeTemp & " SET  " & NomeColonna & " = " & ValoreInserito
+                sql = " UPDATE " & NomeTemp & " SET  " & NomeColonna & " = " & CDbl(ValoreInserito).ToString(System.Globalization.CultureInfo.InvariantCulture)
                 cn.Execute(sql)
             End If
 
@@ -422,6 +421,15 @@ Partial Friend Class I_Iva
 
         Ridimensiona()
 
+        SalvaValore = ""
+        Exit Sub
+ErroreScrittura:
+        If rrcd1.State <> ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        MsgBox(Err.Description, 16)
+        DataGrid2.Rows(PosDgv1).Cells(ColIndex).Value = SalvaValore
         SalvaValore = ""
 
 
