@@ -113,7 +113,10 @@ Partial Friend Class I_Iva
 
 
             If IsNt(Id_SedeGlobale) Then IdSedeGlobal()
+            Errore = False
             Aggiorna_Iva()
+            ' A posting that failed is rolled back and the entry stays on the form.
+            If Errore Then GoTo L0
             MemorizzaData()
             MemorizzaData()
             Elimina_tmp()

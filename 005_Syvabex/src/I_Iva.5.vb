@@ -68,12 +68,15 @@ Partial Friend Class I_Iva
         Loop Until IsNt(rigasped) = False
         EseguiSqlComm("Update  " & NomeTemp & " set NumeroTransazione = " & rigasped)
 
+        ' The journal rows are written in one transaction, which errore rolls back.
+        cn.BeginTrans()
         rrcd4.Open("select * from partitadoppia where idtransazione =0", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         ' aggiorniamo i record di partita doppia
         Nrmov.Text = rigasped
         ' Only project ids above 10000001 take their seat of competence from the project.
         If IsNt(C_ProgettoRendiconto) = False And C_ProgettoRendiconto > 10000001 Then
             C_SedeCompetenza = Sede_progetto(C_ProgettoRendiconto)
+            EseguiSqlComm("update " & NomeTemp & " set    idsedecompetenza = " & C_SedeCompetenza)
         End If
 
         Dim valore_cambio As Double = 1
@@ -86,7 +89,7 @@ Partial Friend Class I_Iva
         ' in the loop below.
         If rrcd30.EOF = False Then
             valore_cambio = F_TassoRendiconto(StringaValuta(rrcd30.Fields("IdValuta").Value), rrcd30.Fields("dataFattura").Value, rrcd30.Fields("idprogettorendiconto").Value)
-            Valuta_Tran = F_ValutaIso(F_ValutaReport(rrcd4.Fields("idprogettorendiconto").Value))
+            Valuta_Tran = F_ValutaIso(F_ValutaReport(rrcd30.Fields("idprogettorendiconto").Value))
         End If
         While rrcd30.EOF = False
             On Error GoTo errore
@@ -163,11 +166,15 @@ Partial Friend Class I_Iva
             rrcd4.Fields("AvereRendiconto").Value = rrcd4.Fields("importoprelievi").Value * valore_cambio
             rrcd4.Fields("IsoValuta").Value = Valuta_Tran
             rrcd4.Fields("TassoCambio").Value = (1 / valore_cambio)
+            On Error GoTo errore
             Cn_rcd1Update(rrcd4)
             rrcd30.MoveNext()
         End While
         rrcd30.Close()
         rrcd4.Close()
+        cn.CommitTrans()
+        ' The rows are posted, so errors in the follow-up updates are skipped.
+        On Error Resume Next
         ' These follow-up updates run after both recordsets are closed and are keyed by the
         ' transaction number.
         P_AggiornaLoco(rigasped, Id_SedeGlobale)
@@ -186,11 +193,18 @@ prossimo:
         Cursor = Cursors.Default
         Exit Sub
 errore:
-        ' After the message, execution continues at the line following the one that failed, so
-        ' Resume prossimo is never reached.
+        ' After the message the pending row is dropped, the journal rows are rolled back and the
+        ' recordsets closed; Errore tells Command1_Click to keep the entry. Then prossimo
+        ' restores the cursor and leaves the sub.
         MsgBox(Err.Description)
-        Resume Next
-        Resume prossimo
+        Errore = True
+        Resume annulla
+annulla:
+        On Error Resume Next
+        rrcd4.CancelUpdate()
+        cn.RollbackTrans()
+        Close_rrcd()
+        GoTo prossimo
     End Sub
 
 End Class
