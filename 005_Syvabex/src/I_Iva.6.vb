@@ -45,7 +45,6 @@ Partial Class I_Iva
             sql = sql & NomeTemp & " .Aliquota, "
             sql = sql & NomeTemp & " .QuotaDeduzione, "
             sql = sql & NomeTemp & " .IDConto, "
-            sql = sql & NomeTemp & " .idsedecompetenza, "
             sql = sql & NomeTemp & " .TipoIva, "
             sql = sql & NomeTemp & " .TraIva, "
             sql = sql & vbCrLf & " IvaTipoTrattamento.Tipo"
@@ -159,10 +158,10 @@ Partial Class I_Iva
                 rrcd1.Fields("idconto").Value = IdContoiva
                 rrcd1.Fields("IdGruppo").Value = Conto_Collegato(rrcd1.Fields("idconto").Value)
 
-                ' From here errors are skipped silently until the handler is restored before the
-                ' reverse entries. A failing field assignment leaves that field as it was and the
+                ' From here errors go to the error handler, which shows the message and carries on.
+                ' A failing field assignment leaves that field as it was and the
                 ' row is still saved.
-                On Error Resume Next
+                On Error GoTo errore
                 DescrizioneConto = "Iva " & tipoiva & "  " & rrcd0.Fields("Aliquota").Value & " %"
                 If Len(DescrizioneRiga.Text) < 61 Then
                     rrcd1.Fields("Description").Value = DescrizioneConto
@@ -252,7 +251,7 @@ Partial Class I_Iva
                 rrcd1.Fields("DataFattura").Value = DataFattura.Text
                 If tipoiva = "V" Or tipoiva = "AR" Or tipoiva = "VD" Then
                     'Scrittura in Dare
-                    rrcd1.Fields("Europrelievi").Value = rrcd1.Fields("Europrelievi").Value + Calcolo_Iva - Calcolo_Iva_Deducibile
+                    rrcd1.Fields("Europrelievi").Value = Calcolo_Iva - Calcolo_Iva_Deducibile
                     If C_Valuta > 1001 And Not IsNt(TassoCambio.Text) Then
                         rrcd1.Fields("importoprelievi").Value = Math.Round(rrcd1.Fields("Europrelievi").Value / CDbl(TassoCambio.Text), 2)
                     Else
@@ -262,7 +261,7 @@ Partial Class I_Iva
                     rrcd1.Fields("Eurodepositi").Value = 0
                 Else
                     'Scrittura in Avere
-                    rrcd1.Fields("Eurodepositi").Value = rrcd1.Fields("Eurodepositi").Value + Calcolo_Iva - Calcolo_Iva_Deducibile
+                    rrcd1.Fields("Eurodepositi").Value = Calcolo_Iva - Calcolo_Iva_Deducibile
                     rrcd1.Fields("importoprelievi").Value = 0
                     If C_Valuta > 1001 And Not IsNt(TassoCambio.Text) Then
                         rrcd1.Fields("importodepositi").Value = Math.Round(rrcd1.Fields("Eurodepositi").Value / CDbl(TassoCambio.Text), 2)
@@ -339,8 +338,7 @@ Partial Class I_Iva
         EseguiSqlComm(TblInput)
 
         If CheckBox1.CheckState = CheckState.Checked Then
-            ' The error handler is restored, since Resume Next has been in force since the lines
-            ' were written.
+            ' The error handler is set again before the reverse entries are written.
             On Error GoTo errore
 
             ' Each VAT line is copied with deposits and withdrawals swapped, so it is offset by an
