@@ -160,8 +160,8 @@ Friend Class I_IvaCorrispettivi
             ' Cleared before posting so that, after Registra, a True value comes from this posting
             ' and not from an earlier one.
             ApriDbSede.Errore = False
-            ' From here AlIva and Quota must hold numbers. They are filled only when a tax
-            ' treatment is committed or confirmed with Enter in DCTraiva.
+            ' From here AlIva and Quota must hold numbers. They are filled at Load for the default
+            ' treatment and when a tax treatment is committed or confirmed with Enter in DCTraiva.
             Errore_Dati = False
             ' Splits the gross total in Eurodepositi. This first pass gives a provisional base
             ' scaled by Quota: base = total / (100 + rate) * Quota. With total 122, rate 22 and
@@ -609,9 +609,10 @@ Continua:
         ' Register section used by the date lookups and by Registra.
         Sezionale_Iva = 1
         ' This default replaces the one set in CaricaDcTraiva. DCTraiva shows the matching
-        ' description only once it is entered, and AlIva and Quota stay empty until a treatment is
-        ' committed or confirmed.
+        ' description only once it is entered; AlIva and Quota are filled here for this default.
         C_traiva = F_TraivaCorr()
+        AlIva.Text = FormatNumber(F_AliquotaIva(C_traiva), 2)
+        Quota.Text = FormatNumber(F_QuotaDetr(C_traiva), 2)
         C_Valuta = 1001
         DCValute.Text = CaricaValore("valute", "descrizione", "id", C_Valuta)
 
@@ -930,8 +931,8 @@ Continua:
         End With
     End Sub
     Private Sub Registra()
-        ' Any error in this routine is passed over and the next statement runs. This also covers
-        ' errors raised inside MemorizzaData.
+        ' Errors while drawing the numbers are passed over and the next statement runs. Errors
+        ' while writing the rows, including those raised inside MemorizzaData, undo the posting.
         On Error Resume Next
 Salta_Fatt:
         ' Draws the next receipts-register number for section Sezionale_Iva. The call repeats
@@ -945,6 +946,8 @@ Salta:
         Call AggiornaProgressivoPrimaNotaserie(Nr_Contatore)
         If IsNothing.IsNt(Nr_Contatore) = True Then GoTo Salta
         Call Close_rrcd()
+        On Error GoTo ErrRegistra
+        cn.BeginTrans()
         ' This recordset is opened only for AddNew. No row returned by this filter is read or
         ' changed.
         rrcd1.Open("select * from partitadoppia where idtransazione =0", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
@@ -1163,6 +1166,18 @@ Salta:
 
         ' Runs after the third row has been saved.
         Call MemorizzaData()
+        cn.CommitTrans()
+        Exit Sub
+ErrRegistra:
+        ApriDbSede.Errore = True
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
+        ' An error inside the handler would not be trapped, so the undo runs after Resume.
+        Resume Annulla
+Annulla:
+        On Error Resume Next
+        rrcd1.CancelUpdate()
+        cn.RollbackTrans()
+        Call Close_rrcd()
 
     End Sub
 
