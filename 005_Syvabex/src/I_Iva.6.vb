@@ -89,11 +89,11 @@ Partial Class I_Iva
         rscr1.Open("Select * from " & NomeTempTotali, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         Do While Not rrcd1.EOF
             If Not IsNt(rrcd1.Fields("Aliquota").Value) And Not IsNt(rrcd1.Fields("Imponibile").Value) Then
-                ' Tax is (taxable × rate + 0.4) / 100, rounded to 2 decimals. For example, 123.45
-                ' at 22% gives (2715.9 + 0.4) / 100 = 27.163, which becomes 27.16. Rows with a
+                ' Tax is taxable × rate / 100, worked out in Decimal and rounded to cents with halves
+                ' going up: 12.25 at 22% gives 2.695, which becomes 2.70. Rows with a
                 ' null rate or taxable amount get no tax, code or description.
-                rscr1.Fields("IvaEuro").Value = (((rscr1.Fields("Imponibile").Value * rscr1.Fields("Aliquota").Value) + 0.4) / 100)
-                rscr1.Fields("IvaEuro").Value = Math.Round(rscr1.Fields("IvaEuro").Value, 2)
+                rscr1.Fields("IvaEuro").Value = CDec(rscr1.Fields("Imponibile").Value) * CDec(rscr1.Fields("Aliquota").Value) / 100
+                rscr1.Fields("IvaEuro").Value = Math.Round(CDec(rscr1.Fields("IvaEuro").Value), 2, MidpointRounding.AwayFromZero)
                 rscr1.Fields("Sigla").Value = "IVA" & rscr1.Fields("Aliquota").Value
                 rscr1.Fields("descrizione").Value = "IVA al " & rscr1.Fields("Aliquota").Value & "%"
                 rscr1.Update()

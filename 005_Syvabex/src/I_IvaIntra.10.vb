@@ -12,7 +12,7 @@ Partial Class I_IvaIntra
         cn.Execute("delete from " & NomeTemp & " where TraIva =" & Tipo_IvaND())
         cn.Execute("delete from " & NomeTempTotali)
         ' Debit-side types total deposits minus withdrawals, and credit-side types the reverse.
-        ' Any other tipoiva, such as VD, inserts nothing, so no VAT lines are posted.
+        ' Any other tipoiva inserts nothing, so no VAT lines are posted.
         If tipoiva = "A" Or tipoiva = "VR" Then
             ' INSERT ... SELECT maps columns by position, so the sum labelled IvaEuro is stored in
             ' Imponibile. IvaEuro is only filled by the loop further down.
@@ -39,8 +39,6 @@ Partial Class I_IvaIntra
             sql = sql & NomeTemp & " .Aliquota, "
             sql = sql & NomeTemp & " .QuotaDeduzione, "
             sql = sql & NomeTemp & " .IDConto, "
-            ' Totals are also split by idsedecompetenza here, although that column is not copied.
-            sql = sql & NomeTemp & " .idsedecompetenza, "
             sql = sql & NomeTemp & " .TipoIva, "
             sql = sql & NomeTemp & " .TraIva, "
             sql = sql & vbCrLf & " IvaTipoTrattamento.Tipo"
@@ -51,7 +49,7 @@ Partial Class I_IvaIntra
             On Error GoTo errori
             EseguiSqlComm(sql)
         Else
-            If tipoiva = "V" Or tipoiva = "AR" Or tipoiva = "RA" Then
+            If tipoiva = "V" Or tipoiva = "AR" Or tipoiva = "RA" Or tipoiva = "VD" Then
                 sql = "INSERT INTO " & NomeTempTotali
                 sql = sql & vbCrLf & "("
                 sql = sql & vbCrLf & " Aliquota, "
@@ -90,12 +88,10 @@ Partial Class I_IvaIntra
             While Not rrcd1.EOF
                 ' Rows with a null rate or base are left without a computed tax.
                 If Not IsNt(rrcd1.Fields("Aliquota").Value) And Not IsNt(rrcd1.Fields("Imponibile").Value) Then
-                    ' Tax is (Imponibile × Aliquota + 0.4) / 100, then rounded to cents. The +0.4
-                    ' adds 0.004 after the division. For example, 10.10 at 22 gives (222.2 + 0.4)
-                    ' / 100 = 2.226, which rounds to 2.23 rather than 2.22. Math.Round here uses
-                    ' banker's rounding on exact midpoints.
-                    .Fields("IvaEuro").Value = (.Fields("Imponibile").Value * .Fields("Aliquota").Value + 0.4) / 100
-                    .Fields("IvaEuro").Value = Math.Round(.Fields("IvaEuro").Value, 2)
+                    ' Tax is Imponibile × Aliquota / 100, worked out in Decimal and rounded to cents
+                    ' with halves going up: 12.25 at 22 gives 2.695, which becomes 2.70.
+                    .Fields("IvaEuro").Value = CDec(.Fields("Imponibile").Value) * CDec(.Fields("Aliquota").Value) / 100
+                    .Fields("IvaEuro").Value = Math.Round(CDec(.Fields("IvaEuro").Value), 2, MidpointRounding.AwayFromZero)
 
                     .Fields("Sigla").Value = "IVA" & .Fields("Aliquota").Value
                     .Fields("descrizione").Value = "IVA al " & .Fields("Aliquota").Value & "%"
@@ -199,9 +195,9 @@ Partial Class I_IvaIntra
             If IsNt(rrcd1.Fields("importodepositi").Value) Then rrcd1.Fields("importodepositi").Value = 0
 
 
-            ' For V, AR and VD the tax is posted as a withdrawal, and for all other types as a
+            ' For V, AR, VD and RA the tax is posted as a withdrawal, and for all other types as a
             ' deposit. The opposite side is cleared.
-            If tipoiva = "V" Or tipoiva = "AR" Or tipoiva = "VD" Then
+            If tipoiva = "V" Or tipoiva = "AR" Or tipoiva = "VD" Or tipoiva = "RA" Then
                 rrcd1.Fields("europrelievi").Value = rrcd1.Fields("europrelievi").Value + Calcolo_Iva_Deducibile
 
                 ' When C_Valuta is above 1001 and a rate is given, the currency amount is the euro
@@ -273,7 +269,7 @@ Continues:
             rrcd1.Fields("DataFattura").Value = DataFattura.Text
 
 
-            If tipoiva = "V" Or tipoiva = "AR" Or tipoiva = "VD" Then
+            If tipoiva = "V" Or tipoiva = "AR" Or tipoiva = "VD" Or tipoiva = "RA" Then
                 ' Only the remainder is posted here, for example 22.01 − 8.80 = 13.21.
                 rrcd1.Fields("europrelievi").Value = rrcd1.Fields("europrelievi").Value + Calcolo_Iva - Calcolo_Iva_Deducibile
 
@@ -367,9 +363,12 @@ andre:
         If Not IsNt(C_ProgettoRendiconto) Then EseguiSqlComm("update " & NomeTemp & " set    idprogettorendiconto = " & C_ProgettoRendiconto)
 
         Exit Sub
-' The message is shown and execution resumes at the next statement, so later steps still run.
+' The message is shown and processing stops; a VAT line half added is dropped and any recordset
+' left open is closed.
 errori:
         MsgBox(Err.Description)
-        Resume Next
+        If rrcd0.State <> ObjectStateEnum.adStateClosed Then rrcd0.Close()
+        If rrcd1.State <> ObjectStateEnum.adStateClosed AndAlso rrcd1.EditMode = EditModeEnum.adEditAdd Then rrcd1.CancelUpdate()
+        If rrcd1.State <> ObjectStateEnum.adStateClosed Then rrcd1.Close()
     End Sub
 End Class

@@ -239,11 +239,11 @@ Partial Friend Class I_IvaIntra
                 'Aggiornamento totali iva 
                 ' Dalla tabella totali iva calcolo le percentuali per memorizzarle su DB 
                 If IsNt(rrcd1.Fields("Aliquota").Value) = False And IsNt(rrcd1.Fields("Imponibile").Value) = False Then
-                    ' With Imponibile 1000 and Aliquota 22, 22000 + 0.4 = 22000.4, which divided
-                    ' by 100 gives 220.004 and rounds to 220.00. The added 0.004 nudges values
-                    ' just under a rounding boundary upward.
-                    .Fields("IvaEuro").Value = (.Fields("Imponibile").Value * .Fields("Aliquota").Value + 0.4) / 100
-                    .Fields("IvaEuro").Value = Math.Round(.Fields("IvaEuro").Value, 2)
+                    ' Tax is Imponibile × Aliquota / 100, worked out in Decimal and rounded to
+                    ' cents with halves going up, as CaricaIva does: 12.25 at 22 gives 2.695,
+                    ' which becomes 2.70.
+                    .Fields("IvaEuro").Value = CDec(.Fields("Imponibile").Value) * CDec(.Fields("Aliquota").Value) / 100
+                    .Fields("IvaEuro").Value = Math.Round(CDec(.Fields("IvaEuro").Value), 2, MidpointRounding.AwayFromZero)
                     .Fields("Sigla").Value = "IVA" & .Fields("Aliquota").Value
                     .Fields("descrizione").Value = "IVA al " & .Fields("Aliquota").Value & "%"
                     .Update()

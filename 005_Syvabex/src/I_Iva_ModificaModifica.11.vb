@@ -93,12 +93,10 @@ Partial Friend Class I_Iva_ModificaModifica
             ' Rows with no rate or no taxable amount are left without IvaEuro, Sigla or
             ' descrizione.
             If Not IsNt(rrcd1.Fields("Aliquota").Value) And Not IsNt(rrcd1.Fields("Imponibile").Value) Then
-                ' The tax is (Imponibile × Aliquota + 0.4) / 100, then rounded to 2 decimals. The
-                ' +0.4 adds 0.004 before rounding. For example, 100 at 22 gives 2200.4 / 100 =
-                ' 22.004, which rounds to 22.00. Math.Round here rounds a midpoint to the even
-                ' digit.
-                rrcd1.Fields("IvaEuro").Value = ((rrcd1.Fields("Imponibile").Value * rrcd1.Fields("Aliquota").Value + 0.4) / 100)
-                rrcd1.Fields("IvaEuro").Value = Math.Round(rrcd1.Fields("IvaEuro").Value, 2)
+                ' The tax is Imponibile × Aliquota / 100 in Decimal, rounded to 2 decimals with
+                ' halves going up: 12.25 at 22 gives 2.695, which rounds to 2.70.
+                rrcd1.Fields("IvaEuro").Value = CDec(rrcd1.Fields("Imponibile").Value) * CDec(rrcd1.Fields("Aliquota").Value) / 100
+                rrcd1.Fields("IvaEuro").Value = Math.Round(CDec(rrcd1.Fields("IvaEuro").Value), 2, MidpointRounding.AwayFromZero)
                 rrcd1.Fields("Sigla").Value = "IVA" & rrcd1.Fields("Aliquota").Value
                 rrcd1.Fields("descrizione").Value = "IVA al " & rrcd1.Fields("Aliquota").Value & "%"
                 rrcd1.Update()

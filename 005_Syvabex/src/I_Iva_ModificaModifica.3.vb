@@ -236,10 +236,10 @@ Partial Friend Class I_Iva_ModificaModifica
             Do While Not .EOF
                 ' Rows with a Null rate or base are left without IvaEuro, Sigla or description.
                 If IsNt(rrcd1.Fields("Aliquota").Value) = False And IsNt(rrcd1.Fields("Imponibile").Value) = False Then
-                    ' For example, base 123.45 at 22%: (2715.9 + 0.4) / 100 = 27.163, which rounds
-                    ' to 27.16.
-                    .Fields("IvaEuro").Value = ((.Fields("Imponibile").Value * .Fields("Aliquota").Value) + 0.4) / 100
-                    .Fields("IvaEuro").Value = Math.Round(.Fields("IvaEuro").Value, 2)
+                    ' Base × rate / 100 in Decimal, halves rounded up: 12.25 at 22% gives 2.695,
+                    ' which rounds to 2.70.
+                    .Fields("IvaEuro").Value = CDec(.Fields("Imponibile").Value) * CDec(.Fields("Aliquota").Value) / 100
+                    .Fields("IvaEuro").Value = Math.Round(CDec(.Fields("IvaEuro").Value), 2, MidpointRounding.AwayFromZero)
                     .Fields("Sigla").Value = "IVA" & .Fields("Aliquota").Value
                     .Fields("descrizione").Value = "IVA al " & .Fields("Aliquota").Value & "%"
                     .Update()
