@@ -102,9 +102,9 @@ Partial Friend Class I_IvaIntra
             rrcd1.Fields("DataReport").Value = Data_report.Text
             rrcd1.Fields("IdValuta").Value = C_Valuta
             rrcd1.Fields("idprogettorendiconto").Value = C_ProgettoRendiconto
-            rrcd1.Fields("importoprelievi").Value = ImportoPrelievi.Text
+            rrcd1.Fields("importoprelievi").Value = IIf(IsNt(ImportoPrelievi.Text), 0, ImportoPrelievi.Text)
             rrcd1.Fields("europrelievi").Value = Europrelievi.Text
-            rrcd1.Fields("importodepositi").Value = ImportoDepositi.Text
+            rrcd1.Fields("importodepositi").Value = IIf(IsNt(ImportoDepositi.Text), 0, ImportoDepositi.Text)
             rrcd1.Fields("eurodepositi").Value = Eurodepositi.Text
 
             rrcd1.Fields("SezIva").Value = Sezionale_Iva
@@ -287,11 +287,11 @@ Partial Friend Class I_IvaIntra
     Private Function LeggiC_Totalefattura() As Decimal
 
         ' The sign of the total depends on the register type. For A and VR, withdrawals minus
-        ' deposits; for V, RA and AR, deposits minus withdrawals. Only rows with TraIva = 1 are
+        ' deposits; for V, VD, RA and AR, deposits minus withdrawals. Only rows with TraIva = 1 are
         ' summed.
         If tipoiva = "A" Or tipoiva = "VR" Then
             TblInput = "SELECT Sum([EuroPrelievi]-[EuroDepositi]) AS TotaleFattura FROM  " & NomeTemp & " WHERE ((( " & NomeTemp & ".TraIva)=1))"
-        ElseIf tipoiva = "V" Or tipoiva = "RA" Or tipoiva = "AR" Then
+        ElseIf tipoiva = "V" Or tipoiva = "VD" Or tipoiva = "RA" Or tipoiva = "AR" Then
             TblInput = "SELECT Sum([EuroDepositi]-[EuroPrelievi]) AS TotaleFattura FROM  " & NomeTemp & " WHERE ((( " & NomeTemp & ".TraIva)=1))"
         End If
         On Error GoTo L0
