@@ -192,6 +192,7 @@ Partial Friend Class I_IvaIntra
         ' rrcd0 is shared and must be closed on entry. It is closed again at the end so the next
         ' call can reopen it.
         rrcd0.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+        Try
 
         ' With no register row, or with a tipoiva other than the purchase and sales codes below,
         ' Data.Text and Data_definitiva keep their previous values.
@@ -225,7 +226,11 @@ Partial Friend Class I_IvaIntra
                 End If
             End If
         End If
-        rrcd0.Close()
+        Catch ex As InvalidCastException
+            ' A register with no last dates yet keeps the previous values.
+        Finally
+            rrcd0.Close()
+        End Try
     End Sub
     Private Sub VisualizzaTrattamentoIva()
         On Error Resume Next
