@@ -52,11 +52,12 @@ Partial Class I_IvaIntra
             End If
         End If
 
-        ' OraPuoi is only set to True here, never cleared, so a True left from an earlier pass
-        ' also lets the entry through.
+        ' OraPuoi is set here on every pass, so only a balanced entry gets through.
         If C_TotaleContropartite = C_TotaleFattura And
             Not IsNothing.IsNt(C_TotaleFattura) Then
             OraPuoi = True
+        Else
+            OraPuoi = False
         End If
 
         If OraPuoi = False Then
@@ -86,11 +87,11 @@ Partial Class I_IvaIntra
             Exit Sub
         End If
 
-        ' These conversions run before the On Error handler is set. Text that is not a number here
-        ' is not handled by erro_Form.
+        ' These conversions run after the On Error handler is set. Text that is not a number here
+        ' is handled by erro_Form.
+        On Error GoTo erro_Form
         Dim s As Decimal = CDec(.saldo.Text)
         Dim Lira2000 As Decimal = CDec(.saldoeuro.Text)
-        On Error GoTo erro_Form
 
         If IsNumeric(.saldoeuro.Text) Then
         Else
@@ -196,9 +197,7 @@ uscirediq:
         Exit Sub
 erro_Form:
         MsgBox(Err.Description)
-        ' Resume Next carries on after the failing statement, so the steps after an error shown
-        ' here still run.
-        Resume Next
+        ' After the message the click ends at uscirediq, so no step after the error runs.
         Resume uscirediq
     End With
     End Sub
