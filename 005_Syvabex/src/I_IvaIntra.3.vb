@@ -142,8 +142,9 @@ Partial Class I_IvaIntra
         End If
         Dim NomeDgv As String = DataGrid2.Columns(e.ColumnIndex).Name
         On Error Resume Next
-        ' If the cell value cannot convert to String, as with DBNull, the error is skipped and
-        ' SalvaValore keeps the value from the previous edit.
+        ' Reset first so that if the cell value cannot convert to String, as with DBNull, the
+        ' skipped error leaves SalvaValore empty instead of the value from the previous edit.
+        SalvaValore = Nothing
         SalvaValore = DataGrid2.Rows(PosDgv1).Cells(NomeDgv).Value
     End Sub
 
