@@ -115,7 +115,7 @@ Partial Class I_IvaIntra
         Dim ValoreCellaDbl As Double
 
         ' Numeric text is converted to Double and back to a string, so "05" is stored as "5".
-        ValoreCella = DataGrid2.Rows(PosDgv1).Cells(NomeColonna).Value
+        If Not IsDBNull(DataGrid2.Rows(PosDgv1).Cells(NomeColonna).Value) Then ValoreCella = DataGrid2.Rows(PosDgv1).Cells(NomeColonna).Value
         If IsNumeric(ValoreCella) Then
             ValoreCellaDbl = CDbl(ValoreCella)
             ValoreCella = ValoreCellaDbl
@@ -246,18 +246,8 @@ Partial Class I_IvaIntra
 
                     End If
 
-                    If NomeColonna Like "DataFattura" Then
-
-                        DataFattura.Text = ValoreCella
-                        ' This update has no WHERE clause, so every line of NomeTemp gets the same
-                        ' invoice date.
-                        sql = "Update " & NomeTemp & " Set "
-                        sql &= vbCrLf & " DataFattura = " & StringaData(Val_Data)
-                        cn.Execute(sql)
-                    End If
-
-                    Dim DatadaveriferB As String
-                    DatadaveriferB = DataGrid2.Rows(PosDgv1).Cells("dataReport").Value
+                    Dim DatadaveriferB As String = ""
+                    If Not IsDBNull(DataGrid2.Rows(PosDgv1).Cells("dataReport").Value) Then DatadaveriferB = DataGrid2.Rows(PosDgv1).Cells("dataReport").Value
 
                     Dim sedecompetenza As Double = C_SedeCompetenza
                     Dim progettorendiconto As Double = C_ProgettoRendiconto
@@ -307,6 +297,16 @@ Partial Class I_IvaIntra
                         DataGrid2.Rows(PosDgv1).Cells(PosCol).Value = SalvaValore
                         SalvaValore = ""
                         Exit Sub
+                    End If
+
+                    If NomeColonna Like "DataFattura" Then
+
+                        DataFattura.Text = ValoreCella
+                        ' This update has no WHERE clause, so every line of NomeTemp gets the same
+                        ' invoice date.
+                        sql = "Update " & NomeTemp & " Set "
+                        sql &= vbCrLf & " DataFattura = " & StringaData(Val_Data)
+                        cn.Execute(sql)
                     End If
 
                     If NomeColonna Like "Datareport" Then
