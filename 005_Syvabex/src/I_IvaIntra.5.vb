@@ -128,7 +128,7 @@ Partial Friend Class I_IvaIntra
             CaricaValoriControlli.CaricaCB(ComboBox1, "SELECT Idpagamento, Descrizione From condizionipagamento ORDER BY  Descrizione", "Descrizione", "Idpagamento")
 
             On Error Resume Next
-            DataCombo2.Text = CaricaValoriControlli.CaricaValore("contatti", "nomesocietà", "idcontatto", C_Contatto)
+            DataCombo2.Text = CaricaValoriControlli.CaricaValore("contatti", "NomeSocietà + ' ' + Badge", "idcontatto", C_Contatto)
             ComboBox1.Text = CaricaValoriControlli.CaricaValore("condizionipagamento ", "Descrizione", "Idpagamento", C_Pagamento)
 
 
