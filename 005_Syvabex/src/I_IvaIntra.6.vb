@@ -42,13 +42,13 @@ Partial Friend Class I_IvaIntra
         IdGruppoIva = rrcd0.Fields("idconto1").Value
         rrcd0.Close()
 
-        ' A/AR rows are rewritten to V/VR. Replace changes every "A" in tipoiva, so "AR" becomes
-        ' "VR" and "RA" becomes "RV".
+        ' A/AR rows are rewritten to V/VR. Only tipoiva "A" and "AR" are rewritten, so "AR" becomes
+        ' "VR" and other values such as "RA" are kept.
         sql = "update " & NomeTemp & "  set tipoIva = 'V' where tipoiva = 'A'"
         cn.Execute(sql)
         sql = "update " & NomeTemp & "  set tipoIva = 'VR' where tipoiva = 'AR'"
         cn.Execute(sql)
-        tipoiva = Replace(tipoiva, "A", "V")
+        If tipoiva = "A" Or tipoiva = "AR" Then tipoiva = Replace(tipoiva, "A", "V")
 
 
         ' VAT rows written by a previous run carry these TraIva codes (see the AddNew blocks
