@@ -151,6 +151,7 @@ L0:
               "INNER JOIN  IvaTrattamento ON partitadoppia.TraIva = IvaTrattamento.IdAutoNumber "
         sql = sql & vbCrLf & " where "
         sql = sql & vbCrLf & " IvaTrattamento.Tipo Between 97 and 99 "
+        sql = sql & vbCrLf & " AND partitadoppia.idsede = " & Id_SedeGlobale
         sql = sql & vbCrLf & " AND Numerotransazione =" & Nr_ContatorePd
 
         rrcd0.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
@@ -459,10 +460,10 @@ L0:
                 rrcd4.Update()
             End If
         End If
-        ' When the block above did not run, both recordsets are already closed here and the error
-        ' falls to whichever handler is active.
-        rrcd0.Close()
-        rrcd4.Close()
+        ' When the block above did not run, both recordsets are already closed here, so each is
+        ' closed only while still open.
+        If rrcd0.State <> ObjectStateEnum.adStateClosed Then rrcd0.Close()
+        If rrcd4.State <> ObjectStateEnum.adStateClosed Then rrcd4.Close()
 
         sql = "select * from partitadoppiaCollegate"
         sql = sql & vbCrLf & " where numerotransazione = " & Nr_ContatorePd
