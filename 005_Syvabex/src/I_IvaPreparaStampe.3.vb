@@ -35,7 +35,7 @@ Partial Class I_IvaPreparaStampe
             TblInput = " select * from LiquidazioneIva "
             rrcd1.Open(TblInput, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
             Do While Not rrcd0.EOF
-                If rrcd0.Fields("iddata").Value = Mese_Prima And rrcd0.Fields("SaldoCredito").Value > 0 Then
+                If rrcd0.Fields("iddata").Value = DataPrima And rrcd0.Fields("SaldoCredito").Value > 0 Then
                     rrcd1.AddNew()
                     rrcd1.Fields("periodo").Value = Mese_Prima
                     rrcd1.Fields("Sigla").Value = "AP"
@@ -45,11 +45,11 @@ Partial Class I_IvaPreparaStampe
                     rrcd1.Fields("descrizione").Value = "Riporto dal periodo precedente"
                     rrcd1.Fields("Aliquota").Value = 0
                     rrcd1.Fields("QuotaDeduzione").Value = 100
-                    rrcd1.Fields("AImponibileValuta").Value = 1001
+                    rrcd1.Fields("AImponibileValuta").Value = 0
                     rrcd1.Fields("AImponibileEuro").Value = 0
                     rrcd1.Fields("AIvaDeducibile").Value = 0
                     rrcd1.Fields("AIvaNonDeducibile").Value = 0
-                    rrcd1.Fields("VImponibileValuta").Value = 1001
+                    rrcd1.Fields("VImponibileValuta").Value = 0
                     rrcd1.Fields("VImponibileEuro").Value = 0
                     rrcd1.Fields("VIvaDebito").Value = 0
 
@@ -163,15 +163,17 @@ Partial Class I_IvaPreparaStampe
                 rrcd1.MoveFirst()
             End If
 
-            ' New and matched rows both restart these six amounts at zero, which also replaces the
-            ' 1001 set above. VIvaDebito is not reset, so it keeps adding up across groups that
-            ' share a row.
-            rrcd1.Fields("AImponibileValuta").Value = 0
-            rrcd1.Fields("AImponibileEuro").Value = 0
-            rrcd1.Fields("AIvaDeducibile").Value = 0
-            rrcd1.Fields("AIvaNonDeducibile").Value = 0
-            rrcd1.Fields("VImponibileValuta").Value = 0
-            rrcd1.Fields("VImponibileEuro").Value = 0
+            ' New rows restart these six amounts at zero, which also replaces the 1001 set above.
+            ' Matched rows keep their amounts, so they keep adding up across groups that share a
+            ' row.
+            If rrcd1.EditMode = EditModeEnum.adEditAdd Then
+                rrcd1.Fields("AImponibileValuta").Value = 0
+                rrcd1.Fields("AImponibileEuro").Value = 0
+                rrcd1.Fields("AIvaDeducibile").Value = 0
+                rrcd1.Fields("AIvaNonDeducibile").Value = 0
+                rrcd1.Fields("VImponibileValuta").Value = 0
+                rrcd1.Fields("VImponibileEuro").Value = 0
+            End If
 
             ' Purchases are VAT types starting with "A", plus "RA". Every other type goes to the
             ' sales side.

@@ -96,11 +96,11 @@ Partial Class I_IvaPreparaStampe
                 rrcd1.Fields("descrizione").Value = "Riporto dal periodo precedente"
                 rrcd1.Fields("Aliquota").Value = 0
                 rrcd1.Fields("QuotaDeduzione").Value = 100
-                rrcd1.Fields("AImponibileValuta").Value = 1001
+                rrcd1.Fields("AImponibileValuta").Value = 0
                 rrcd1.Fields("AImponibileEuro").Value = 0
                 rrcd1.Fields("AIvaDeducibile").Value = 0
                 rrcd1.Fields("AIvaNonDeducibile").Value = 0
-                rrcd1.Fields("VImponibileValuta").Value = 1001
+                rrcd1.Fields("VImponibileValuta").Value = 0
                 rrcd1.Fields("VImponibileEuro").Value = 0
                 rrcd1.Fields("VIvaDebito").Value = 0
                 rrcd1.Fields("AIvaDeducibile").Value = rrcd0.Fields("SaldoCredito").Value
