@@ -270,11 +270,11 @@ Passa:
 
                 rrcd1.Fields("Aliquota").Value = rrcd0.Fields("Aliquota").Value
                 rrcd1.Fields("QuotaDeduzione").Value = rrcd0.Fields("QuotaDeduzione").Value
-                rrcd1.Fields("AImponibileValuta").Value = 1001
+                rrcd1.Fields("AImponibileValuta").Value = 0
                 rrcd1.Fields("AImponibileEuro").Value = 0
                 rrcd1.Fields("AIvaDeducibile").Value = 0
                 rrcd1.Fields("AIvaNonDeducibile").Value = 0
-                rrcd1.Fields("VImponibileValuta").Value = 1001
+                rrcd1.Fields("VImponibileValuta").Value = 0
                 rrcd1.Fields("VImponibileEuro").Value = 0
                 rrcd1.Fields("VIvaDebito").Value = 0
 
