@@ -102,7 +102,7 @@ Partial Friend Class I_IvaPreparaStampe
             End If
 
             TblInput = " select * from LiquidazioneIva"
-            TblInput = TblInput & " where sigla = '" & Replace(Sigla, "'", "''") & "' and SezIva = " & rrcd0.Fields("SezIva").Value
+            TblInput = TblInput & " where sigla = '" & Replace(Mid(Sigla, 1, 5), "'", "''") & "' and SezIva = " & rrcd0.Fields("SezIva").Value
             ' For treatment type 7, each deduction quota gets its own settlement row.
             If rrcd0.Fields("Tipo").Value = 7 Then
                 TblInput = TblInput & " and QuotaDeduzione = " & rrcd0.Fields("QuotaDeduzione").Value
@@ -120,7 +120,7 @@ Partial Friend Class I_IvaPreparaStampe
                 ' stop the run.
                 On Error GoTo ErroreAggiornamento1
                 rrcd1.Fields("periodo").Value = CDate(Mese_Ultimo)
-                ' Only the first five characters of the key are stored.
+                ' Only the first five characters of the key are stored, as the lookup above uses.
                 rrcd1.Fields("Sigla").Value = Mid(Sigla, 1, 5)
                 rrcd1.Fields("SezIva").Value = rrcd0.Fields("SezIva").Value
                 rrcd1.Fields("TraIva").Value = rrcd0.Fields("TraIva").Value
@@ -156,7 +156,7 @@ Partial Friend Class I_IvaPreparaStampe
                 ' amount: deposits minus withdrawals.
                 If rrcd0.Fields("TraIva").Value <> Tipo_IvaND() And rrcd0.Fields("TraIva").Value <> Tipo_IvaPD() And rrcd0.Fields("TraIva").Value <> Tipo_Iva() Then 'Non è IVA
 
-                    If Not IsNt(rrcd0.Fields("SommaDiEuroDepositi").Value) Then rrcd1.Fields("AImponibileValuta").Value = rrcd1.Fields("AImponibileValuta").Value + rrcd0.Fields("SommaDiImportoDepositi").Value
+                    If Not IsNt(rrcd0.Fields("SommaDiImportoDepositi").Value) Then rrcd1.Fields("AImponibileValuta").Value = rrcd1.Fields("AImponibileValuta").Value + rrcd0.Fields("SommaDiImportoDepositi").Value
                     If Not IsNt(rrcd0.Fields("SommaDiImportoPrelievi").Value) Then rrcd1.Fields("AImponibileValuta").Value = rrcd1.Fields("AImponibileValuta").Value - rrcd0.Fields("SommaDiImportoPrelievi").Value
 
                     If Not IsNt(rrcd0.Fields("SommaDiEuroDepositi").Value) Then rrcd1.Fields("AImponibileEuro").Value = rrcd1.Fields("AImponibileEuro").Value + rrcd0.Fields("SommaDiEuroDepositi").Value
@@ -178,8 +178,8 @@ Partial Friend Class I_IvaPreparaStampe
                 ' deductible and non-deductible VAT change no total, although the row is still
                 ' written.
                 If rrcd0.Fields("TraIva").Value <> Tipo_IvaND() And rrcd0.Fields("TraIva").Value <> Tipo_IvaPD() And rrcd0.Fields("TraIva").Value <> Tipo_Iva() Then
-                    If Not IsNt(rrcd0.Fields("SommaDiEuroDepositi").Value) Then rrcd1.Fields("VImponibileValuta").Value = rrcd1.Fields("VImponibileValuta").Value - rrcd0.Fields("SommaDiEuroDepositi").Value
-                    If Not IsNt(rrcd0.Fields("SommaDiEuroPrelievi").Value) Then rrcd1.Fields("VImponibileValuta").Value = rrcd1.Fields("VImponibileValuta").Value + rrcd0.Fields("SommaDiEuroPrelievi").Value
+                    If Not IsNt(rrcd0.Fields("SommaDiImportoDepositi").Value) Then rrcd1.Fields("VImponibileValuta").Value = rrcd1.Fields("VImponibileValuta").Value - rrcd0.Fields("SommaDiImportoDepositi").Value
+                    If Not IsNt(rrcd0.Fields("SommaDiImportoPrelievi").Value) Then rrcd1.Fields("VImponibileValuta").Value = rrcd1.Fields("VImponibileValuta").Value + rrcd0.Fields("SommaDiImportoPrelievi").Value
 
                     If Not IsNt(rrcd0.Fields("SommaDiEuroDepositi").Value) Then rrcd1.Fields("VImponibileEuro").Value = rrcd1.Fields("VImponibileEuro").Value - rrcd0.Fields("SommaDiEuroDepositi").Value
                     If Not IsNt(rrcd0.Fields("SommaDiEuroPrelievi").Value) Then rrcd1.Fields("VImponibileEuro").Value = rrcd1.Fields("VImponibileEuro").Value + rrcd0.Fields("SommaDiEuroPrelievi").Value

@@ -14,11 +14,11 @@ Partial Class I_IvaPreparaStampe
 
             Case 1 'Mensile
 
-                If Mese.Text > 12 Then
+                If IsNothing.IsNt(Mese.Text) Then
                     MsgBox("Seleziona il mese")
                     Mese.Focus()
                     Exit Sub
-                ElseIf IsNothing.IsNt(Mese.Text) Then
+                ElseIf Mese.Text > 12 Then
                     MsgBox("Seleziona il mese")
                     Mese.Focus()
                     Exit Sub
@@ -236,7 +236,7 @@ Passa:
             End If
 
             tblinput = " select * from LiquidazioneIva"
-            tblinput = tblinput & " where sigla = '" & Replace(Sigla, "'", "''") & "' " _
+            tblinput = tblinput & " where sigla = '" & Replace(Mid(Sigla, 1, 5), "'", "''") & "' " _
                 & "and SezIva = " & rrcd0.Fields("SezIva").Value
 
             ' Only treatment type 7 also matches on QuotaDeduzione, so its rows with different
@@ -254,8 +254,8 @@ Passa:
                 On Error GoTo errori
 
                 rrcd1.Fields("periodo").Value = Mese_Ultimo
-                ' The lookup above uses the full Sigla, but only its first 5 characters are stored
-                ' here.
+                ' The lookup above and the value stored here both use only the first 5 characters
+                ' of Sigla.
                 rrcd1.Fields("Sigla").Value = Mid(Sigla, 1, 5)
                 rrcd1.Fields("SezIva").Value = rrcd0.Fields("SezIva").Value
                 rrcd1.Fields("TraIva").Value = rrcd0.Fields("TraIva").Value
@@ -293,7 +293,7 @@ Passa:
 
                 If rrcd0.Fields("TraIva").Value <> Tipo_IvaND() And rrcd0.Fields("TraIva").Value <> Tipo_IvaPD() And rrcd0.Fields("TraIva").Value <> Tipo_Iva() Then
 
-                    If Not IsNothing.IsNt(rrcd0.Fields("SommaDiEuroDepositi").Value) Then rrcd1.Fields("AImponibileValuta").Value = rrcd1.Fields("AImponibileValuta").Value + rrcd0.Fields("SommaDiImportoDepositi").Value
+                    If Not IsNothing.IsNt(rrcd0.Fields("SommaDiImportoDepositi").Value) Then rrcd1.Fields("AImponibileValuta").Value = rrcd1.Fields("AImponibileValuta").Value + rrcd0.Fields("SommaDiImportoDepositi").Value
 
                     If Not IsNothing.IsNt(rrcd0.Fields("SommaDiImportoPrelievi").Value) Then rrcd1.Fields("AImponibileValuta").Value = rrcd1.Fields("AImponibileValuta").Value - rrcd0.Fields("SommaDiImportoPrelievi").Value
                     If Not IsNothing.IsNt(rrcd0.Fields("SommaDiEuroDepositi").Value) Then rrcd1.Fields("AImponibileEuro").Value = rrcd1.Fields("AImponibileEuro").Value + rrcd0.Fields("SommaDiEuroDepositi").Value
@@ -319,8 +319,8 @@ Passa:
 
             ElseIf rrcd0.Fields("TraIva").Value <> Tipo_IvaND() And rrcd0.Fields("TraIva").Value <> Tipo_IvaPD() And rrcd0.Fields("TraIva").Value <> Tipo_Iva() Then
 
-                If Not IsNothing.IsNt(rrcd0.Fields("SommaDiEuroDepositi").Value) Then rrcd1.Fields("VImponibileValuta").Value = rrcd1.Fields("VImponibileValuta").Value - rrcd0.Fields("SommaDiEuroDepositi").Value
-                If Not IsNothing.IsNt(rrcd0.Fields("SommaDiEuroPrelievi").Value) Then rrcd1.Fields("VImponibileValuta").Value = rrcd1.Fields("VImponibileValuta").Value + rrcd0.Fields("SommaDiEuroPrelievi").Value
+                If Not IsNothing.IsNt(rrcd0.Fields("SommaDiImportoDepositi").Value) Then rrcd1.Fields("VImponibileValuta").Value = rrcd1.Fields("VImponibileValuta").Value - rrcd0.Fields("SommaDiImportoDepositi").Value
+                If Not IsNothing.IsNt(rrcd0.Fields("SommaDiImportoPrelievi").Value) Then rrcd1.Fields("VImponibileValuta").Value = rrcd1.Fields("VImponibileValuta").Value + rrcd0.Fields("SommaDiImportoPrelievi").Value
 
                 If Not IsNothing.IsNt(rrcd0.Fields("SommaDiEuroDepositi").Value) Then rrcd1.Fields("VImponibileEuro").Value = rrcd1.Fields("VImponibileEuro").Value - rrcd0.Fields("SommaDiEuroDepositi").Value
                 If Not IsNothing.IsNt(rrcd0.Fields("SommaDiEuroPrelievi").Value) Then rrcd1.Fields("VImponibileEuro").Value = rrcd1.Fields("VImponibileEuro").Value + rrcd0.Fields("SommaDiEuroPrelievi").Value
