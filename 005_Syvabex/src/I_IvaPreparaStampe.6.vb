@@ -72,8 +72,9 @@ ERR_ElaboraDate:
 	
 	Private Sub I_IvaPreparaStampe_Load(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles MyBase.Load
 		
-		' Translation runs first. The query below then overwrites Label2 with the Italian
-		' "Mese"/"Trim." text.
+		' Translation runs first. The query below then sets Label2 with the Italian
+		' "Mese"/"Trim." text; for a monthly settlement the translation is applied again for the
+		' other languages, while "Trim.", which has no translation, stays.
 		Call TraduciFormI_IvaPreparaStampe()
 		
 		
@@ -99,6 +100,11 @@ ERR_ElaboraDate:
         End If
 
         Call Close_rrcd()
+
+        Select Case Id_LinguaClient
+            Case "EN", "ES", "PO", "FR"
+                If Liquidazione = 1 Then Call TraduciFormI_IvaPreparaStampe()
+        End Select
 
 	End Sub
 	
@@ -238,6 +244,9 @@ ERR_ElaboraDate:
         If eventArgs.KeyCode = System.Windows.Forms.Keys.F12 Then
             ' F12 puts the row height back to the value set at load.
             Me.DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In Me.DataGrid1.Rows
+                r.Height = 19
+            Next
         Else
 
         End If
