@@ -231,7 +231,7 @@ Partial Friend Class I_IvaPreparaStampe
         TblInput = TblInput & " FROM         LiquidazioneIva "
         rrcd2.Open(TblInput, cn, 1, 2, -1) '2 , adLockPessimistic
 
-        TblInput = " select * from Ivamensile where iddata = " & Mese_Adesso
+        TblInput = " select * from Ivamensile where iddata = " & StringaData(Mese_Adesso)
         rrcd1.Open(TblInput, cn, 1, 2, -1) '2 , adLockPessimistic
         If rrcd1.EOF Then
             rrcd1.AddNew()
