@@ -28,12 +28,12 @@ Partial Friend Class I_IvaIntra
         DCSezionale.Text = CaricaValoriControlli.CaricaValore("ivasezionale", "LEFT(CAST(id AS NVARChar(18)), 2) + ' ' + descrizione  as descrizione", "id", Sezionale_Iva)
         C_ProgettoRendiconto = 10000001
 
-        ' The two codes depend on the client language: P/PR for English, A/AR for any other
+        ' The two codes depend on the client language: P/PD for English, A/AR for any other
         ' language.
         If Id_LinguaClient = "EN" Then
             With Combo4
                 .Items.Add("P")
-                .Items.Add("PR")
+                .Items.Add("PD")
             End With
 
         Else

@@ -364,8 +364,8 @@ Friend Class I_Iva_Modifica
                 TblInput = TblInput & " and seziva = " & C_Sezionale_Iva
                 TblInput = TblInput & " and numerofattura = " & C_fattura
                 TblInput = TblInput & " order by traiva"
-                ' From here an error shows its message and execution resumes at the line after the
-                ' one that failed.
+                ' From here an error shows its message and leaves the routine without opening the
+                ' edit form.
                 On Error GoTo L0
                 cn.Execute(TblInput)
                 LoadForm("I_Iva_ModificaModifica", True)
@@ -379,7 +379,7 @@ Friend Class I_Iva_Modifica
         Exit Sub
 L0:
         MsgBox(Err.Description)
-        Resume Next
+        Exit Sub
     End Sub
 
     Private Sub Command4_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command4.Click
@@ -428,9 +428,9 @@ Non_trovata:
             With Combo4
                 .Items.Add("C")
                 .Items.Add("P")
-                .Items.Add("PR")
+                .Items.Add("PD")
                 .Items.Add("S")
-                .Items.Add("SD")
+                .Items.Add("PS")
             End With
         Else
             With Combo4
@@ -467,7 +467,7 @@ Non_trovata:
     ''' Entering a new search disables Edit until a row is double-clicked again.
     ''' </summary>
     Private Sub Numero_Ricerca_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Numero_Ricerca.Enter
-        With Nrmov : .Select(0, Len(.Text)) : End With
+        With Numero_Ricerca : .Select(0, Len(.Text)) : End With
         Command2.Enabled = False
     End Sub
 
