@@ -171,12 +171,14 @@ L0:
     Private Function LeggiC_Totalefattura() As Decimal
         ' The sign follows the VAT type: A and VR total withdrawals minus deposits, V, RA and AR
         ' total deposits minus withdrawals. For example, a type A row with EuroPrelievi 122 and
-        ' EuroDepositi 0 gives 122.00. Any other type leaves TblInput with the text it already
-        ' held.
+        ' EuroDepositi 0 gives 122.00. Any other type returns 0 without running a query.
         If tipoiva = "A" Or tipoiva = "VR" Then
             TblInput = "SELECT Sum([EuroPrelievi]-[EuroDepositi]) AS TotaleFattura FROM  " & NomeTemp & " WHERE ((( " & NomeTemp & ".TraIva)=1))"
         ElseIf tipoiva = "V" Or tipoiva = "RA" Or tipoiva = "AR" Then
             TblInput = "SELECT Sum([EuroDepositi]-[EuroPrelievi]) AS TotaleFattura FROM  " & NomeTemp & " WHERE ((( " & NomeTemp & ".TraIva)=1))"
+        Else
+            LeggiC_Totalefattura = 0
+            Exit Function
         End If
         On Error GoTo L0
         ' rrcd21 is shared with F_TotaleFattura and DCBitem_Enter. It must be closed before any of
