@@ -139,7 +139,7 @@ Partial Friend Class I_Iva_ModificaModifica
             Calcolo_Iva_Deducibile = CDbl(Math.Round(Calcolo_Iva * (QuotaDeduzione) / 100, 2))
             ' A quota above 99 takes the whole tax as deductible, so no rounding remainder
             ' produces a stray non-deductible row.
-            If rrcd0.Fields("QuotaDeduzione").Value > 99 Then
+            If QuotaDeduzione > 99 Then
                 Calcolo_Iva_Deducibile = Calcolo_Iva
             End If
             If IsNt(Calcolo_Iva_Deducibile) = True Then GoTo rileva
@@ -235,6 +235,8 @@ rileva:
                 rrcd1.Fields("NumerofatturaAcquisto").Value = NumeroFattura.Text
             End If
             rrcd1.Fields("DataFattura").Value = DataFattura.Text
+            If IsNt(rrcd1.Fields("europrelievi").Value) = True Then rrcd1.Fields("europrelievi").Value = 0
+            If IsNt(rrcd1.Fields("eurodepositi").Value) = True Then rrcd1.Fields("eurodepositi").Value = 0
             If tipoiva = "V" Or tipoiva = "AR" Or tipoiva = "VD" Then
                 ' The non-deductible amount is the total tax minus the deductible part, so the two
                 ' rows add back to Calcolo_Iva.
