@@ -201,8 +201,8 @@ errore_CalcolaTotaliPCP:
             MsgBox(S_SelCurr, MsgBoxStyle.OkOnly)
             DataCombo3.Enabled = True
             DataCombo3.Focus()
-        End If
-        If Not IsDate(Data.Text) Then
+            Errore = True
+        ElseIf Not IsDate(Data.Text) Then
             MsgBox(S_WrongDate, MsgBoxStyle.OkOnly)
             Data.Focus()
             Errore = True
