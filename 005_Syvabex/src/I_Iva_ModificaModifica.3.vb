@@ -171,7 +171,7 @@ Partial Friend Class I_Iva_ModificaModifica
             EseguiSqlComm(sql)
 
         Else
-            If tipoiva = "V" Or tipoiva = "AR" Or tipoiva = "RA" Then
+            If tipoiva = "V" Or tipoiva = "AR" Or tipoiva = "RV" Then
                 sql = "INSERT INTO " & NomeTempTotali
                 sql = sql & vbCrLf & "("
                 sql = sql & vbCrLf & " Aliquota, "
@@ -421,6 +421,9 @@ Partial Friend Class I_Iva_ModificaModifica
                     .Fields("NumeroFattura").Value = 0
                     If IsNt(NumeroFattura.Text) = False Then .Fields("NumerofatturaAcquisto").Value = NumeroFattura.Text
                     .Fields("DataFattura").Value = DataFattura.Text
+
+                    If IsNt(rrcd1.Fields("europrelievi").Value) Then .Fields("europrelievi").Value = 0
+                    If IsNt(rrcd1.Fields("eurodepositi").Value) Then .Fields("eurodepositi").Value = 0
 
                     If tipoiva = "V" Or tipoiva = "AR" Or tipoiva = "VD" Then
                         .Fields("europrelievi").Value = .Fields("europrelievi").Value + Calcolo_Iva - Calcolo_Iva_Deducibile
