@@ -8,7 +8,7 @@ Partial Class I_Iva_ModificaModifica
         TblOutput = TblOutput & " and idsede = " & Sede_Passaggio
         EseguiSqlComm(TblOutput)
 
-        On Error Resume Next
+        On Error GoTo ERR_InsRecord_Click
 
         cn.Execute("Update " & NomeTemp & "  set numerofattura = " & C_fattura)
 
@@ -30,6 +30,8 @@ Partial Class I_Iva_ModificaModifica
 
         Do While rrcd0.EOF = False
             rrcd4.AddNew()
+            ' partitadoppiaIntra has no NrPr, IDPagamento or Badge column: those copies fail and
+            ' are skipped. A failed save of the row is reported.
             On Error Resume Next
             rrcd4.Fields("idconto").Value = rrcd0.Fields("idconto").Value
 
@@ -89,6 +91,7 @@ Partial Class I_Iva_ModificaModifica
             End If
 
 
+            On Error GoTo ERR_InsRecord_Click
             rrcd4.Update()
 
             rrcd0.MoveNext()
@@ -101,7 +104,8 @@ Partial Class I_Iva_ModificaModifica
         Exit Sub
 ERR_InsRecord_Click:
         MsgBox(Err.Description)
-        Resume Next
+        If rrcd4.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd4.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
+        Close_rrcd()
     End Sub
 
 End Class
