@@ -88,7 +88,7 @@ L0:
             rrcd4!TraIva = 0
             rrcd4!idsedecompetenza = rrcd0!idsedecompetenza
             rrcd4!idsedeamm = rrcd0!idsedeamm
-            rrcd4!idContatto = 0
+            If IsDBNull(rrcd0!idcontatto) Then rrcd4!idContatto = 0
             rrcd4!IDPagamento = 0
             rrcd4!EuroDepositi = rrcd0!EuroDepositi
             rrcd4!europrelievi = rrcd0!europrelievi
@@ -97,6 +97,7 @@ L0:
             ' Each copied line adds its reversed net, withdrawals minus deposits. A line with
             ' 22.00 in deposits and 0 in withdrawals moves the total by -22.00.
             Totaledaaddebitare = Totaledaaddebitare - rrcd4("Eurodepositi") + rrcd4("EuroPrelievi")
+            On Error GoTo L1
             If F_UsaBadge(rrcd4!idconto) Then
                 rrcd4!Badge = CaricaValore("contatti", "badge", "idcontatto", C_Contatto)
             End If
@@ -149,17 +150,17 @@ L0:
         rrcd0.Close()
 
         GIVA = 0
-        ' Sums deposits minus withdrawals over lines whose VAT treatment type is 97 to 99. Unlike
-        ' the other queries it has no idsede filter, so lines with the same transaction number in
-        ' other sites are included.
+        ' Sums deposits minus withdrawals over lines whose VAT treatment type is 97 to 99. Like
+        ' the other queries it is limited to the current site.
         sql = "Select Sum(EuroDepositi-Europrelievi) as Iva from partitadoppia INNER JOIN  IvaTrattamento ON partitadoppia.TraIva = IvaTrattamento.IdAutoNumber "
         sql = sql & vbCrLf & " where "
         sql = sql & vbCrLf & " IvaTrattamento.Tipo Between 97 and 99 "
+        sql = sql & vbCrLf & " AND partitadoppia.idsede = " & Sede_Passaggio
         sql = sql & vbCrLf & " AND Numerotransazione =" & Nr_ContatorePd
 
         rrcd0.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
-        If Not rrcd0.EOF Then
+        If Not rrcd0.EOF AndAlso Not IsDBNull(rrcd0!Iva) Then
             GIVA = rrcd0!Iva
         End If
         rrcd0.Close()
@@ -362,9 +363,9 @@ L0:
         rrcd4.Close()
 
 
-        ' The rounding line is written only when the rounded amount differs from
-        ' Totaledaaddebitare, that is whenever GIVA or the rounding changed it.
-        If Not (IsNothing.IsNt(importiire) = True) And (Not importiire = Totaledaaddebitare) Then
+        ' The rounding line is written only when GIVA is set and the rounded amount differs from
+        ' Totaledaaddebitare; otherwise the whole total is already booked.
+        If Not (IsNothing.IsNt(importiire) = True) And (Not importiire = Totaledaaddebitare) And Not IsNothing.IsNt(GIVA) Then
 
             ' Restores the jump to L1, so from here a failed step shows a message instead of being
             ' skipped.
@@ -449,12 +450,13 @@ L0:
                 rrcd4!Darerendiconto = rrcd4!ImportoDepositi * C_TassoRend
                 rrcd4!AvereRendiconto = rrcd4!importoprelievi * C_TassoRend
                 rrcd4!IsoValuta = C_valRend
+                rrcd4!TassoReport = 1 / C_TassoRend
                 rrcd4.Update()
             End If
         End If
 
-        rrcd0.Close()
-        rrcd4.Close()
+        If rrcd0.State <> ObjectStateEnum.adStateClosed Then rrcd0.Close()
+        If rrcd4.State <> ObjectStateEnum.adStateClosed Then rrcd4.Close()
 
         ' These calls work on the new transaction and its site, so they run after all its lines
         ' are inserted.
