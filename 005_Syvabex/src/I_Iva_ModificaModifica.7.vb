@@ -36,7 +36,7 @@ Partial Friend Class I_Iva_ModificaModifica
             Exit Sub
         End If
 
-        If NomeColonna Like "idContatto " Then
+        If NomeColonna Like "idContatto" Then
             DataGrid2.Rows(PosDgv1).Cells(NomeColonna).Value = SalvaValore
             SalvaValore = ""
             Exit Sub
@@ -115,6 +115,7 @@ Esci:
             sql = sql & vbCrLf & " where  idTransazione=" & DataGrid2.Rows(PosDgv1).Cells("idTransazione").Value
             ' A keyset cursor with pessimistic locking gives an updatable recordset, so Fields(0)
             ' can be written back with Update.
+            On Error GoTo ErroreSalvataggio
             rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             Rs.Fields(0).Value = ImportoTastiera
             Rs.Update()
@@ -183,16 +184,9 @@ Esci:
                     SalvaValore = ""
                     Return
                 End If
-                If NomeColonna Like "DataFattura" Then
-                    DataFattura.Text = ImportoTastiera
-                    ' No WHERE clause, so every row of NomeTemp gets the same invoice date.
-                    sql = "Update " & NomeTemp & " Set "
-                    sql = sql & vbCrLf & " DataFattura = " & StringaData(Val_Data)
-                    cn.Execute(sql)
-                End If
                 ' The report date is read from the grid even when the invoice date was the column
                 ' edited, so both edits go through the same date checks.
-                Dim ValDataReportstr As String = DataGrid2.Rows(PosDgv1).Cells("dataReport").Value
+                Dim ValDataReportstr As String = If(IsDBNull(DataGrid2.Rows(PosDgv1).Cells("dataReport").Value), "", DataGrid2.Rows(PosDgv1).Cells("dataReport").Value)
                 Dim ValSede As Double = C_SedeCompetenza
                 Dim VProgetto As Double = C_ProgettoRendiconto
                 If IsNt(ValDataReportstr) Or IsNt(ValSede) Or IsNt(VProgetto) Then
@@ -220,6 +214,13 @@ Esci:
                     SalvaValore = ""
                     Return
                 End If
+                If NomeColonna Like "DataFattura" Then
+                    DataFattura.Text = ImportoTastiera
+                    ' No WHERE clause, so every row of NomeTemp gets the same invoice date.
+                    sql = "Update " & NomeTemp & " Set "
+                    sql = sql & vbCrLf & " DataFattura = " & StringaData(Val_Data)
+                    cn.Execute(sql)
+                End If
                 If NomeColonna Like "Datareport" Then
                     Val_Data = ValDataReportstr
                     Data_report.Text = ImportoTastiera
@@ -232,9 +233,9 @@ Esci:
 
             End If
 
-            ' From here any failing statement is skipped and the next one runs, so a failed write
-            ' still ends with Ridimensiona and SalvaValore cleared, and nothing tells the user.
-            On Error Resume Next
+            ' From here a failing statement goes to ErroreSalvataggio, which tells the user and
+            ' puts the old value back.
+            On Error GoTo ErroreSalvataggio
 
             If NomeColonna Like "Description" Then
                 ' Description is cut to 60 characters, Ref_Nr to 50 and the invoice number to 15.
@@ -316,6 +317,16 @@ Esci:
             DataGrid2.Rows(PosDgv1).Cells(NomeColonna).Value = SalvaValore
             SalvaValore = ""
         End If
+        Exit Sub
+ErroreSalvataggio:
+        ' A failed write is reported, the recordset is released and the old value is put back.
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
+        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        DataGrid2.Rows(PosDgv1).Cells(NomeColonna).Value = SalvaValore
+        SalvaValore = ""
     End Sub
 
     Private Sub DataGrid2_DataError(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewDataErrorEventArgs) Handles DataGrid2.DataError
