@@ -8,7 +8,7 @@ Partial Friend Class I_Iva_ModificaModifica
     ''' its own, and the rest are added in the loop.
     ''' </summary>
     Private Sub Aggiorna_Iva()
-        On Error GoTo errore
+        On Error GoTo erroreApertura
 
         TblOutput = " delete  From partitadoppia"
 
@@ -26,6 +26,7 @@ Partial Friend Class I_Iva_ModificaModifica
         ' Both sets are ordered by idcontatto desc, so the first row written is the temp row with
         ' the highest idcontatto.
         rrcd0.Open("select * from " & NomeTemp & " order by idcontatto desc", cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+        On Error GoTo errore
 
         If Not rrcd0.EOF Then
 
@@ -40,6 +41,7 @@ Partial Friend Class I_Iva_ModificaModifica
 
         End If
 
+        If rrcd0.EOF Then GoTo fine
         If rrcd1.EOF Then
             rrcd1.AddNew()
 
@@ -127,6 +129,7 @@ Partial Friend Class I_Iva_ModificaModifica
         rrcd1.Fields("AvereRendiconto").Value = rrcd1.Fields("importoprelievi").Value * C_TassoRend
         rrcd1.Fields("IsoValuta").Value = C_valRend
         rrcd1.Fields("TassoReport").Value = 1 / C_TassoRend
+        On Error GoTo errore
         rrcd1.Update()
         On Error Resume Next
         rrcd0.MoveNext()
@@ -195,9 +198,12 @@ Partial Friend Class I_Iva_ModificaModifica
             rrcd1.Fields("AvereRendiconto").Value = rrcd1.Fields("importoprelievi").Value * C_TassoRend
             rrcd1.Fields("IsoValuta").Value = C_valRend
             rrcd1.Fields("TassoReport").Value = 1 / C_TassoRend
+            On Error GoTo errore
             rrcd1.Update()
+            On Error Resume Next
             rrcd0.MoveNext()
         Loop
+fine:
         rrcd1.Close()
         rrcd0.Close()
         ' These updates run after both recordsets are closed. Aggiorna runs last, so the form's
@@ -213,9 +219,14 @@ Partial Friend Class I_Iva_ModificaModifica
 
 errore:
         MsgBox(Err.Description)
-        ' Resume Next continues with the statement after the failing one, so a failed delete or
-        ' open does not stop the rebuild.
+        ' Resume Next continues with the statement after the failing one.
         Resume Next
+
+erroreApertura:
+        MsgBox(Err.Description)
+        If rrcd1.State <> ObjectStateEnum.adStateClosed Then rrcd1.Close()
+        If rrcd0.State <> ObjectStateEnum.adStateClosed Then rrcd0.Close()
+        Exit Sub
     End Sub
     ''' <summary>
     ''' Copies the form's header fields onto every row of the transaction. It then resets the
@@ -228,6 +239,7 @@ errore:
         tblinput1 = tblinput1 & " And idsede = "
         tblinput1 = tblinput1 & Sede_Passaggio
         rrcd4.Open(tblinput1, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+        Try
 
         Do While rrcd4.EOF = False
             If rrcd4.Fields("numerotransazione").Value <> N_transizione Then
@@ -258,7 +270,9 @@ salta:
             rrcd4.MoveNext()
         Loop
 
-        rrcd4.Close()
+        Finally
+            rrcd4.Close()
+        End Try
         ' Every temp row is reset to payment 0. Only rows with idcontatto > 0 then receive
         ' C_Pagamento, and only when it is not IsNt.
         EseguiSqlComm("update " & NomeTemp & " set    idpagamento =  0")
