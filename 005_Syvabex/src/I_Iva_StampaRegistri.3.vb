@@ -136,9 +136,9 @@ Partial Friend Class I_Iva_stamparegistri
         DataGrid1.Columns(3).Width = 200
         DataGrid1.Columns(3).HeaderText = "    Sez. " & vbCrLf & "    "
         DataGrid1.Columns(4).Width = 90
-        DataGrid1.Columns(4).HeaderText = "    Data" & vbCrLf & "Def.Vend."
+        DataGrid1.Columns(4).HeaderText = "    Data" & vbCrLf & "Def.Acq."
         DataGrid1.Columns(5).Width = 90
-        DataGrid1.Columns(5).HeaderText = "    Data" & vbCrLf & "Def.Acq."
+        DataGrid1.Columns(5).HeaderText = "    Data" & vbCrLf & "Def.Vend."
 
         DataGrid1.Columns(4).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
         DataGrid1.Columns(5).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
@@ -169,6 +169,7 @@ L0:
         ' Resume Next lets the drop fail when the table does not exist yet. The table is rebuilt
         ' for every print, so IDs restart at 1.
         EseguiSqlComm("DRop table StampaIva")
+        On Error GoTo L0
 
         sql = "CREATE TABLE [dbo].[StampaIva]("
         sql += vbCrLf & " [ID] [int] IDENTITY(1,1) Not NULL,"
@@ -225,8 +226,9 @@ L0:
             DescrizioneArray(rrcd0.Fields("IdAutonumber").Value) = Stringa
             If Not IsNt(rrcd0.Fields("Aliquota").Value) Then
                 AliqArray(rrcd0.Fields("IdAutonumber").Value) = rrcd0.Fields("Aliquota").Value
-            Else
-                ' Treatments without a rate show their Articolo text in the rate column instead.
+            ElseIf Not IsDBNull(rrcd0.Fields("Articolo").Value) Then
+                ' Treatments without a rate show their Articolo text in the rate column instead;
+                ' with neither, such as the invoice total, the rate column stays empty.
                 AliqArray(rrcd0.Fields("IdAutonumber").Value) = rrcd0.Fields("Articolo").Value
             End If
             rrcd0.MoveNext()
@@ -306,6 +308,7 @@ L0:
 
             Me.Cursor = System.Windows.Forms.Cursors.Default
             MsgBox("Nessuna Registrazione in Iva nel periodo dal " & Mese_Prima & " al " & Stringa)
+            rrcd0.Close()
             Exit Sub
         End If
 
@@ -361,7 +364,7 @@ L0:
 L0:
 
         MsgBox(Err.Description())
-        rrcd0.Close()
+        If rrcd0.State = ADODB.ObjectStateEnum.adStateOpen Then rrcd0.Close()
 
 
     End Sub

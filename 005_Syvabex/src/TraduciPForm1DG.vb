@@ -752,32 +752,32 @@ Module TraduciPForm1DG
                 I_Iva_stamparegistri.DataGrid1.Columns(3).HeaderText = "Sectional"
                 ' Two literals are joined here with no line break between them, so this header
                 ' stays on one line.
-                I_Iva_stamparegistri.DataGrid1.Columns(4).HeaderText = "Date " & " Definitive Sales"
-                I_Iva_stamparegistri.DataGrid1.Columns(5).HeaderText = "Date " & " Definitive Buying"
+                I_Iva_stamparegistri.DataGrid1.Columns(4).HeaderText = "Date " & " Definitive Buying"
+                I_Iva_stamparegistri.DataGrid1.Columns(5).HeaderText = "Date " & " Definitive Sales"
 
 
             Case "ES"
                 I_Iva_stamparegistri.DataGrid1.Columns(1).HeaderText = "Ramas " & " IVA"
                 I_Iva_stamparegistri.DataGrid1.Columns(2).HeaderText = "Seccional"
                 I_Iva_stamparegistri.DataGrid1.Columns(3).HeaderText = "Seccional"
-                I_Iva_stamparegistri.DataGrid1.Columns(4).HeaderText = "Dar " & " final Ventas"
-                I_Iva_stamparegistri.DataGrid1.Columns(5).HeaderText = "Dar " & " Compra Definitivo"
+                I_Iva_stamparegistri.DataGrid1.Columns(4).HeaderText = "Dar " & " Compra Definitivo"
+                I_Iva_stamparegistri.DataGrid1.Columns(5).HeaderText = "Dar " & " final Ventas"
 
 
             Case "PO"
                 I_Iva_stamparegistri.DataGrid1.Columns(1).HeaderText = "Ramos " & " IVA"
                 I_Iva_stamparegistri.DataGrid1.Columns(2).HeaderText = "Secional"
                 I_Iva_stamparegistri.DataGrid1.Columns(3).HeaderText = "Secional"
-                I_Iva_stamparegistri.DataGrid1.Columns(4).HeaderText = "Do final das vendas"
-                I_Iva_stamparegistri.DataGrid1.Columns(5).HeaderText = "Dê Compra Definitive"
+                I_Iva_stamparegistri.DataGrid1.Columns(4).HeaderText = "Dê Compra Definitive"
+                I_Iva_stamparegistri.DataGrid1.Columns(5).HeaderText = "Do final das vendas"
 
 
             Case "FR"
                 I_Iva_stamparegistri.DataGrid1.Columns(1).HeaderText = "Branches de la TVA"
                 I_Iva_stamparegistri.DataGrid1.Columns(2).HeaderText = "En coupe"
                 I_Iva_stamparegistri.DataGrid1.Columns(3).HeaderText = "En coupe"
-                I_Iva_stamparegistri.DataGrid1.Columns(4).HeaderText = "Donnez  ventes finales"
-                I_Iva_stamparegistri.DataGrid1.Columns(5).HeaderText = "Donnez  achat définitif"
+                I_Iva_stamparegistri.DataGrid1.Columns(4).HeaderText = "Donnez  achat définitif"
+                I_Iva_stamparegistri.DataGrid1.Columns(5).HeaderText = "Donnez  ventes finales"
 
             Case Else
                 I_Iva_stamparegistri.DataGrid1.Columns(1).HeaderText = "Sede Gest.Iva"
@@ -785,8 +785,8 @@ Module TraduciPForm1DG
                 I_Iva_stamparegistri.DataGrid1.Columns(3).HeaderText = "Sez. "
                 ' No line break appears in this header. The no-break spaces only pad the gap
                 ' between the two words.
-                I_Iva_stamparegistri.DataGrid1.Columns(4).HeaderText = "Data " & ChrW(160) & " " & ChrW(160) & "Def.Vend."
-                I_Iva_stamparegistri.DataGrid1.Columns(5).HeaderText = "Data " & ChrW(160) & " " & ChrW(160) & "Def.Acq."
+                I_Iva_stamparegistri.DataGrid1.Columns(4).HeaderText = "Data " & ChrW(160) & " " & ChrW(160) & "Def.Acq."
+                I_Iva_stamparegistri.DataGrid1.Columns(5).HeaderText = "Data " & ChrW(160) & " " & ChrW(160) & "Def.Vend."
         End Select
     End Sub
 
