@@ -27,10 +27,8 @@ Partial Module I_PD_Variabili
         ' gets the Italian captions.
         Select Case Id_LinguaClient
 
-            ' Every branch sets the same controls, except that TCOMCombo4 and TCOMCombo7 are set
-            ' in the other four branches but not here. In English they keep whatever text they
-            ' showed before this call. A control added to only some branches keeps the caption of
-            ' whichever language last set it.
+            ' Every branch sets the same controls. A control added to only some branches keeps
+            ' the caption of whichever language last set it.
             Case "EN"
 
             With I_PD_Fondi
@@ -277,6 +275,8 @@ Partial Module I_PD_Variabili
             .TabPage25.Text = "Loans between Branches"
             .TabPage3.Text = "Views"
 
+            .TCOMCombo4.Text = "Select"
+            .TCOMCombo7.Text = "Select"
             ' TCOMDescrizione gets this same English text in all five branches, so it does not
             ' change with the language.
             .TCOMDescrizione.Text = "Compensations between projects"

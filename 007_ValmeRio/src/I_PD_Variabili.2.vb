@@ -23,9 +23,7 @@ Partial Module I_PD_Variabili
         ' Case Else and gets the Italian captions. Portuguese is chosen by "PO", so a caller
         ' holding a different code for Portuguese ends up in Italian.
         Select Case Id_LinguaClient
-            ' English branch. It is the only branch that writes nothing to TCOMCombo4 or
-            ' TCOMCombo7, so after a switch to English those two keep the text set by the previous
-            ' call, or their designer text on a first call.
+            ' English branch.
             Case "EN"
                 ' No assignment reads another control, so the order of lines inside a branch does
                 ' not change the result. Lines are grouped by control-name prefix and sorted by
@@ -244,6 +242,8 @@ Partial Module I_PD_Variabili
                 I_PD_Fondi.TabPage23.Text = "Compensazioni"
                 I_PD_Fondi.TabPage25.Text = "Loans between Branches"
                 I_PD_Fondi.TabPage3.Text = "Views"
+                I_PD_Fondi.TCOMCombo4.Text = "Select"
+                I_PD_Fondi.TCOMCombo7.Text = "Select"
                 ' The TCOM labels use the same numbers as the CNGC labels above, and most of them
                 ' carry the same captions. Keeping the two groups aligned means editing both
                 ' whenever one caption changes.
@@ -383,7 +383,7 @@ Partial Module I_PD_Variabili
                 I_PD_Fondi.ViewRB6.Text = "Transfers Received"
                 I_PD_Fondi.ViewRB7.Text = "Loan to HQ"
                 I_PD_Fondi.ViewRB8.Text = "Transfers to NGO"
-            ' Spanish branch. Unlike English, it also sets TCOMCombo4 and TCOMCombo7, at the place
+            ' Spanish branch. Like English, it also sets TCOMCombo4 and TCOMCombo7, at the place
             ' where those names fall in the sorted order.
             Case "ES"
                 I_PD_Fondi.ACVLabel1.Text = "Fecha"
