@@ -14,6 +14,7 @@ Friend Class I_TrattamentoIva
     Dim Stringa As String
     Private WithEvents ShowAllLabel As New ToolStripStatusLabel("Show &All")
     Private Sub Salvataggio()
+        On Error GoTo chiudi
         ' When IsNt(N_riga) holds a new record is added. Otherwise the row with that IdAutoNumber
         ' is reopened and overwritten.
         If IsNt(N_riga) Then
@@ -53,6 +54,14 @@ continua:
         ' caller.
         On Error Resume Next
         Ridimensiona()
+        Exit Sub
+chiudi:
+        Dim ex As Exception = Err.GetException()
+        On Error GoTo 0
+        ' Close_rrcd cannot close a recordset whose new or edited row is still pending.
+        If rrcd1.State <> ObjectStateEnum.adStateClosed AndAlso rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+        Close_rrcd()
+        Throw ex
     End Sub
     Private Sub Visualizza()
 
@@ -95,6 +104,7 @@ continua:
         Detrazione.Enabled = True
         Aliquota.Text = ""
         C_tipo = 0
+        N_riga = 0
         Sigla.Text = ""
         Combo4.Text = "Seleziona"
         Descrizione.Text = ""
@@ -185,6 +195,7 @@ continua:
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
         If KeyAscii = 13 Or KeyAscii = 9 Then
             eventArgs.Handled = True
+            On Error Resume Next
             If C_tipo = 2 Or C_tipo = 6 Or C_tipo = 7 Then
                 Aliquota.Text = FormatNumber(Aliquota.Text, 2, TriState.False, TriState.UseDefault, TriState.UseDefault)
             Else
@@ -266,6 +277,7 @@ continua:
     End Sub
     Private Sub Descrizione_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Descrizione.Enter
         Dim Err2 As Boolean
+        On Error Resume Next
         ' Like treats "_" literally here, so the code must start with I_, N_, E_, Es_, F_ or P_.
         ' "E_*" does not match "Es_", which is why both are listed. The same list appears in
         ' Descrizione_KeyPress, Descrizione_Leave and Sigla_KeyPress.
@@ -426,6 +438,9 @@ continua:
             Exit Sub
         End If
         If IsNt(DataGrid2.Rows.Count) Then
+            Exit Sub
+        End If
+        If e.RowIndex < 0 Then
             Exit Sub
         End If
         Dim nomecol As String
