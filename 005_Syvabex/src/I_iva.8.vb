@@ -61,6 +61,11 @@ Partial Friend Class I_Iva
 
             ' An empty N_riga adds a new row. Otherwise the existing row with IDTransazione =
             ' N_riga is edited in place.
+            ' A row left pending by a failed save is dropped first, as Close refuses it.
+            If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+                rrcd1.Close()
+            End If
             If IsNt(N_riga) Then
                 TblInput = "select * from  " & NomeTemp
                 rrcd1.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
