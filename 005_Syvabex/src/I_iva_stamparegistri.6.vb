@@ -64,8 +64,9 @@ Partial Friend Class I_Iva_stamparegistri
 			DescrizioneArray(rrcd0.Fields("IdAutonumber").Value) = rrcd0.Fields("descrizione").Value
 			If IsNothing.IsNt(rrcd0.Fields("Aliquota").Value) = False Then
 				AliqArray(rrcd0.Fields("IdAutonumber").Value) = rrcd0.Fields("Aliquota").Value
-			Else
-				' When a code has no rate, its Articolo text is shown in the rate column instead.
+			ElseIf Not IsDBNull(rrcd0.Fields("Articolo").Value) Then
+				' When a code has no rate, its Articolo text is shown in the rate column instead;
+				' with neither, such as the invoice total, the rate column stays empty.
 				AliqArray(rrcd0.Fields("IdAutonumber").Value) = rrcd0.Fields("Articolo").Value
 			End If
 
@@ -124,6 +125,7 @@ Partial Friend Class I_Iva_stamparegistri
 		TblInput = TblInput & " AND (P.TipoIva like '%" & Replace(C_TipoIva, "'", "''") & "%')"
 		TblInput = TblInput & " and (P.DataTransazione BETWEEN"
 		Dim MyMese As Date
+		Dim Stampato As Boolean = False
 
 		' Liquidazione = 1 means a monthly register. Any other value reads Mese as a quarter
 		' number.
@@ -210,24 +212,26 @@ L0:
 			' The starting page is kept apart because Pagina advances while printing.
 			PaginaPrima = Pagina
 			Call StampaMdbNew()
+			Stampato = True
 		End If
 
 
-		' The counters are written back as they stand after printing, together with the period
-		' end. The write-back happens whenever the box is checked.
+		' The period end is written back whenever the box is checked, so a period with nothing
+		' to print still closes and the next one can be printed in final. The counters are
+		' written back, as they stand after printing, only when the period was printed.
 		If Check1.CheckState = System.Windows.Forms.CheckState.Checked Then
 			TblInput = " select * from ivasezionale where id = " & C_Sezionale_Iva
 			rrcd2.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 			If rrcd2.EOF = False Then
 				rrcd2.MoveFirst()
 				If C_TipoIva = "A" Or C_TipoIva = "RA" Or C_TipoIva = "AR" Then
-					rrcd2.Fields("ultimoprogressivoAcquisti").Value = Progressivo
+					If Stampato Then rrcd2.Fields("ultimoprogressivoAcquisti").Value = Progressivo
 					rrcd2.Fields("UltimaDataAcquistir").Value = Mese_Ultimo
-					rrcd2.Fields("UltimaPaginaAcquisti").Value = Pagina
+					If Stampato Then rrcd2.Fields("UltimaPaginaAcquisti").Value = Pagina
 				ElseIf C_TipoIva = "V" Or C_TipoIva = "VR" Or C_TipoIva = "VD" Then
-					rrcd2.Fields("Ultimoprogressivovendite").Value = Progressivo
+					If Stampato Then rrcd2.Fields("Ultimoprogressivovendite").Value = Progressivo
 					rrcd2.Fields("UltimaDatavenditer").Value = Mese_Ultimo
-					rrcd2.Fields("UltimaPaginaVendite").Value = Pagina
+					If Stampato Then rrcd2.Fields("UltimaPaginaVendite").Value = Pagina
 				End If
 			End If
 
