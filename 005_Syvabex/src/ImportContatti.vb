@@ -218,15 +218,16 @@ Errore:
 
         On Error Resume Next
         DataGrid1.Rows(0).Selected = False
-        If IsNT(PosDgvSc) = False Then
-            DataGrid1.FirstDisplayedScrollingRowIndex = PosStartSC
+        If IsNT(PosDgv1) = False Then
+            DataGrid1.FirstDisplayedScrollingRowIndex = PosStart1
             DataGrid1.Rows(DataGrid1.FirstDisplayedScrollingRowIndex).Selected = False
             DataGrid1.Rows(0).Selected = False
-            DataGrid1.Rows(PosDgvSc).Selected = True
+            DataGrid1.Rows(PosDgv1).Selected = True
         End If
 
 Exit Sub
 Errore:
+        MsgBox(Err.Description)
         SalvaInTxtComando(sql)
     End Sub
 
@@ -679,7 +680,9 @@ Errore:
                         .Fields("Badge").Value = NewBadge
                         .Fields("idcontatto").Value = Id_NuovoContatto()
                         .Fields("idSedeLocale").Value = Id_SedeGlobale
-                        .Fields("Mnemo").Value = .Fields("nomesocietà").Value
+                        If IsDBNull(rrcd0.Fields("NomeSocietà").Value) = False Then
+                            .Fields("Mnemo").Value = Strings.Left(rrcd0.Fields("NomeSocietà").Value, 50)
+                        End If
                     End If
                     If IsDBNull(rrcd0.Fields("IdTipoAnagrafica").Value) = False Then
                         .Fields("IdTipoAnagrafica").Value = rrcd0.Fields("IdTipoAnagrafica").Value
@@ -1037,7 +1040,8 @@ Errore:
                     sql = sql & vbCrLf & "WHERE BadgeNuovo =?"
                     EseguiComando(sql, Badge, badgeCancella)
 
-                    .Delete()
+                    sql = "DELETE FROM TMP_Contatti" + NomePc + " WHERE Badge = ? AND BadgeMoveTo = ?"
+                    EseguiComando(sql, badgeCancella, Badge)
                 End If
                 If (EndPar + OnePar > ProgressBar1.Maximum) Then
                     EndPar = 0
@@ -1125,11 +1129,11 @@ Errore:
                 Label1.Text = "Debitors/Creditors - Import"
                 Label21.Text = "Debitors/Creditors - Import"
             Case Is = "ES"
-                Label1.Text = "Devedores/Credores - Importação"
-                Label21.Text = "Devedores/Credores - Importação"
-            Case Is = "PO"
                 Label1.Text = "Deudores/Acreedores - Importación"
                 Label21.Text = "Deudores/Acreedores - Importación"
+            Case Is = "PO"
+                Label1.Text = "Devedores/Credores - Importação"
+                Label21.Text = "Devedores/Credores - Importação"
             Case Is = "FR"
                 Label1.Text = "Débiteurs/Créanciers - Importation"
                 Label21.Text = "Débiteurs/Créanciers - Importation"

@@ -236,8 +236,9 @@ L0:
 
         Exit Sub
 
-' Errors are only logged. The grid keeps whatever was bound before the failure.
+' Errors are shown and logged. The grid keeps whatever was bound before the failure.
 L0:
+        MsgBox(Err.Description)
         SalvaInTxtComando(sql)
     End Sub
 
@@ -368,7 +369,7 @@ L0:
                     rrcd1.Fields("Badge").Value = tb
                     rrcd1.Fields("idcontatto").Value = Id_NuovoContatto()
                     rrcd1.Fields("idSedeLocale").Value = Id_SedeGlobale
-                    rrcd1.Fields("Mnemo").Value = rrcd1.Fields("nomesocietà").Value
+                    rrcd1.Fields("Mnemo").Value = rrcd0.Fields("NomeSocietà").Value
                 End If
                 rrcd1.Fields("IdTipoAnagrafica").Value = rrcd0.Fields("IdTipoAnagrafica").Value
                 rrcd1.Fields("NomeSocietà").Value = rrcd0.Fields("NomeSocietà").Value
