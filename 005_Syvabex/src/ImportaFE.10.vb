@@ -146,7 +146,7 @@ Errori:
         ' between account and badge.
         NomeCella = DataGrid3.Columns(e.ColumnIndex).Name
         SalvaValore = ""
-        SalvaValore = DataGrid3.Rows(PosDgv1).Cells(NomeCella).Value
+        SalvaValore = DataGrid3.Rows(e.RowIndex).Cells(NomeCella).Value
 
         Exit Sub
     End Sub
@@ -162,7 +162,7 @@ Errori:
         N_riga = DataGrid3.Rows(DataGrid3.CurrentRow.Index).Cells("ID").Value
         NomeCella = DataGrid3.Columns(e.ColumnIndex).Name
         SalvaValore = ""
-        SalvaValore = DataGrid3.Rows(PosDgv1).Cells(NomeCella).Value
+        SalvaValore = DataGrid3.Rows(e.RowIndex).Cells(NomeCella).Value
 
         Exit Sub
     End Sub
@@ -397,7 +397,7 @@ Errori:
         If ris = MsgBoxResult.Yes Then
             CommonDialog1Open.FileName = "*.xml"
             CommonDialog1Open.Filter = "Text files |  *.Xml"
-            CommonDialog1Open.ShowDialog()
+            If CommonDialog1Open.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then Exit Sub
             If IsNt(CommonDialog1Open.FileName) = False Then
                 On Error GoTo ERR
                 NomeFileImp.Text = CommonDialog1Open.FileName
@@ -413,6 +413,7 @@ Errori:
 
                 End If
                 rrcd0.Close()
+                On Error Resume Next
 
 
             Else
@@ -439,9 +440,10 @@ Errori:
 
 
         Exit Sub
-' Any error after the file is chosen is ignored and the next statement runs.
+' An error while the chosen file is read and stored is shown and the import stops.
 ERR:
-        Resume Next
+        MsgBox(Err.Description)
+        Exit Sub
     End Sub
 
     Private Sub PulisciTestoXML()
