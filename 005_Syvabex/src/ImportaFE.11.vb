@@ -140,7 +140,8 @@ Partial Public Class ImportaFE
             ' Badge handling runs only when the grid has a CBadge column.
             If DataGrid3.Columns("CBadge") IsNot Nothing Then
 
-                If Not IsDBNull(i) Then
+                Valore = 0
+                If Not IsNothing.IsNt(DataGrid3.Rows(i).Cells("IdConto").Value) Then
 
                     Valore = DataGrid3.Rows(i).Cells("IdConto").Value
                     If Not IsNothing.IsNt(Valore) And Not F_UsaBadge(Valore) Then
