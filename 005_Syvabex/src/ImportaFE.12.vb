@@ -98,9 +98,10 @@ Partial Public Class ImportaFE
                     ' again.
                     rrcd1.Open(TblInput, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
                     If Not rrcd1.EOF Then
-                        ' Existing partitadoppia rows for the contact mark the type with this
-                        ' colour. Without them the type stays editable.
+                        ' Existing partitadoppia rows for the contact lock the type and mark it
+                        ' with this colour. Without them the type stays editable.
                         Me.DataTipoAnagr.BackColor = System.Drawing.ColorTranslator.FromOle(&HC0FFFF)
+                        DataTipoAnagr.Enabled = False
                     Else
                         DataTipoAnagr.BackColor = DataPagamto.BackColor
                         DataTipoAnagr.Enabled = True
@@ -146,13 +147,13 @@ Partial Public Class ImportaFE
                 If IsNothing.IsNt(C_IBAN) = False Then
                     IBAN.Text = C_IBAN
                     ' For a 27-character IBAN, Cin takes characters 3-5, Abi 6-10, Cab 11-15, and
-                    ' C_Corrente the last 13 (27 - 14).
+                    ' C_Corrente the last 12 (27 - 15).
                     Cin.Text = Mid(C_IBAN, 3, 3)
                     Abi.Text = Mid(C_IBAN, 6, 5)
                     Cab.Text = Mid(C_IBAN, 11, 5)
-                    ' A C_IBAN shorter than 14 characters makes Right fail; the On Error Resume
+                    ' A C_IBAN shorter than 15 characters makes Right fail; the On Error Resume
                     ' Next set earlier skips this assignment.
-                    C_Corrente.Text = Strings.Right(C_IBAN, Len(C_IBAN) - 14)
+                    C_Corrente.Text = Strings.Right(C_IBAN, Len(C_IBAN) - 15)
                 End If
             End If
             If IsNothing.IsNt(C_IBAN) = False Then
@@ -162,7 +163,7 @@ Partial Public Class ImportaFE
                     Cin.Text = Mid(C_IBAN, 3, 3)
                     Abi.Text = Mid(C_IBAN, 6, 5)
                     Cab.Text = Mid(C_IBAN, 11, 5)
-                    C_Corrente.Text = Strings.Right(C_IBAN, Len(C_IBAN) - 14)
+                    C_Corrente.Text = Strings.Right(C_IBAN, Len(C_IBAN) - 15)
                 End If
             End If
 
@@ -221,9 +222,9 @@ Partial Public Class ImportaFE
 
 
         If IsNothing.IsNt(Badge.Text) = False Then rrcd1.Fields("Badge").Value = Badge.Text
-        ' This overwrites the 1 set for a new row. C_SedeAn is 0 unless VisualizzaAnagrafica read
-        ' an idsede.
-        rrcd1.Fields("IdSede").Value = C_SedeAn
+        ' A non-zero C_SedeAn overwrites the 1 set for a new row. C_SedeAn is 0 unless
+        ' VisualizzaAnagrafica read an idsede.
+        If C_SedeAn <> 0 Then rrcd1.Fields("IdSede").Value = C_SedeAn
         rrcd1.Fields("IdStato").Value = C_StatoAn
         ' Phone, fax and e-mail are written only when the stored value is empty, so existing
         ' contact details are not overwritten.
@@ -263,7 +264,13 @@ Partial Public Class ImportaFE
         On Error Resume Next
         rrcd1.Fields("Mnemo").Value = rrcd1.Fields("nomesocietà").Value
 
+        Err.Clear()
         rrcd1.Update()
+        If Err.Number <> 0 Then
+            rrcd1.CancelUpdate()
+            rrcd1.Close()
+            Exit Sub
+        End If
         ' The id is read after Update, so a new row's id becomes C_Contatto for linking the
         ' invoice.
         C_Contatto = rrcd1.Fields("Idcontatto").Value

@@ -171,12 +171,12 @@ Partial Public Class ImportaFE
                     IBAN.Text = C_IBAN
                     ' Bank fields are split from the IBAN only when Cin is still empty, so values
                     ' already on the form are kept. Cin takes chars 3-5, Abi 6-10, Cab 11-15, and
-                    ' C_Corrente everything after char 14, which is 13 chars for a 27-char IBAN.
+                    ' C_Corrente everything after char 15, which is 12 chars for a 27-char IBAN.
                     If IsNt(Cin.Text) Then
                         Cin.Text = Mid(C_IBAN, 3, 3)
                         Abi.Text = Mid(C_IBAN, 6, 5)
                         Cab.Text = Mid(C_IBAN, 11, 5)
-                        C_Corrente.Text = Microsoft.VisualBasic.Right(C_IBAN, Microsoft.VisualBasic.Len(C_IBAN) - 14)
+                        C_Corrente.Text = Microsoft.VisualBasic.Right(C_IBAN, Microsoft.VisualBasic.Len(C_IBAN) - 15)
                     End If
                 End If
                 On Error Resume Next

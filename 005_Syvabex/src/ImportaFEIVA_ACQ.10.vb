@@ -91,12 +91,12 @@ Partial Public Class ImportaFEIVA_ACQ
                 If Not IsNt(C_IBAN) Then
                     IBAN.Text = C_IBAN
                     ' The IBAN is split by fixed positions: characters 3-5 go to Cin, 6-10 to Abi,
-                    ' 11-15 to Cab, and the account number takes everything after the first 14
-                    ' characters. For a 27-character IBAN, that is the last 13 characters.
+                    ' 11-15 to Cab, and the account number takes everything after the first 15
+                    ' characters. For a 27-character IBAN, that is the last 12 characters.
                     Cin.Text = Mid(C_IBAN, 3, 3)
                     Abi.Text = Mid(C_IBAN, 6, 5)
                     Cab.Text = Mid(C_IBAN, 11, 5)
-                    C_Corrente.Text = Strings.Right(C_IBAN, Len(C_IBAN) - 14)
+                    C_Corrente.Text = Strings.Right(C_IBAN, Len(C_IBAN) - 15)
                 End If
             End If
             ' The bank fields are rebuilt from C_IBAN whenever Cin is empty, even if the IBAN box
@@ -106,7 +106,7 @@ Partial Public Class ImportaFEIVA_ACQ
                     Cin.Text = Mid(C_IBAN, 3, 3)
                     Abi.Text = Mid(C_IBAN, 6, 5)
                     Cab.Text = Mid(C_IBAN, 11, 5)
-                    C_Corrente.Text = Strings.Right(C_IBAN, Len(C_IBAN) - 14)
+                    C_Corrente.Text = Strings.Right(C_IBAN, Len(C_IBAN) - 15)
                 End If
             End If
 

@@ -202,7 +202,7 @@ Partial Class ImportaFEIVA_ACQ
                             Abi.Text = Mid(C_IBAN, 6, 5)
                             Cab.Text = Mid(C_IBAN, 11, 5)
 
-                            C_Corrente.Text = Strings.Right(C_IBAN, Len(C_IBAN) - 14)
+                            C_Corrente.Text = Strings.Right(C_IBAN, Len(C_IBAN) - 15)
                         End If
                     End If
                     On Error Resume Next

@@ -135,13 +135,13 @@ Partial Public Class ImportaFEIVA_VEN
                 If IsNt(C_IBAN) = False Then
                     IBAN.Text = C_IBAN
                     ' The split is by position. For a 27-character IBAN, Cin gets characters 3–5,
-                    ' Abi 6–10, Cab 11–15 and C_Corrente the last 13. If C_IBAN is shorter than 14
+                    ' Abi 6–10, Cab 11–15 and C_Corrente the last 12. If C_IBAN is shorter than 15
                     ' characters, Right raises an error, which the active On Error Resume Next
                     ' skips.
                     Cin.Text = Mid(C_IBAN, 3, 3)
                     Abi.Text = Mid(C_IBAN, 6, 5)
                     Cab.Text = Mid(C_IBAN, 11, 5)
-                    C_Corrente.Text = Strings.Right(C_IBAN, Len(C_IBAN) - 14)
+                    C_Corrente.Text = Strings.Right(C_IBAN, Len(C_IBAN) - 15)
                 End If
             End If
 
@@ -152,7 +152,7 @@ Partial Public Class ImportaFEIVA_VEN
                     Cin.Text = Mid(C_IBAN, 3, 3)
                     Abi.Text = Mid(C_IBAN, 6, 5)
                     Cab.Text = Mid(C_IBAN, 11, 5)
-                    C_Corrente.Text = Strings.Right(C_IBAN, Len(C_IBAN) - 14)
+                    C_Corrente.Text = Strings.Right(C_IBAN, Len(C_IBAN) - 15)
                 End If
             End If
             C_ContoIrpef = FF_Irpef(C_Contatto)

@@ -186,12 +186,12 @@ Partial Public Class ImportaFEIVA_VEN
 
                     ' The IBAN is split only when Cin is empty, so values already on the form are
                     ' kept. The pieces are characters 3 to 5, 6 to 10, 11 to 15, and everything
-                    ' after the 14th.
+                    ' after the 15th.
                     If IsNt(Cin.Text) Then
                         Cin.Text = Mid(C_IBAN, 3, 3)
                         Abi.Text = Mid(C_IBAN, 6, 5)
                         Cab.Text = Mid(C_IBAN, 11, 5)
-                        C_Corrente.Text = Microsoft.VisualBasic.Right(C_IBAN, Len(C_IBAN) - 14)
+                        C_Corrente.Text = Microsoft.VisualBasic.Right(C_IBAN, Len(C_IBAN) - 15)
                     End If
 
                 End If
