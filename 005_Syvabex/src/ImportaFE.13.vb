@@ -141,7 +141,7 @@ Partial Public Class ImportaFE
         rrcd4!IdProgettoAdmin.Value = 0
 
         rrcd4!importodepositi.Value = 0
-        rrcd4!importoprelievi.Value = 0
+        rrcd4!importoprelievi.Value = rrcd0!ImportoTotaleDocumento.Value
         rrcd4!eurodepositi.Value = 0
         rrcd4!europrelievi.Value = 0
 
@@ -213,16 +213,10 @@ Partial Public Class ImportaFE
         sql = sql & vbCrLf & " SUM(ImponibileImporto) AS ImponibileImporto"
         sql = sql & vbCrLf & " , SUM(Imposta) AS Imposta"
         sql = sql & vbCrLf & " , SUM(ImponibileImporto + Imposta) AS Totale"
-        ' Quantity is summed and price averaged over all temp rows with the same IdConto, not only
-        ' the rows of this group; an account spread over several groups shows the full account
-        ' quantity on each line.
-        sql = sql & vbCrLf & " , (SELECT SUM(Quantita) AS Expr1"
-        sql = sql & vbCrLf & "          FROM FE_Temp" & NomePc & " AS F2"
-        sql = sql & vbCrLf & "          WHERE (IdConto = F.IdConto)) AS Quantita"
+        ' Quantity is summed and price averaged over the temp rows of this group only.
+        sql = sql & vbCrLf & " , SUM(Quantita) AS Quantita"
 
-        sql = sql & vbCrLf & " , (SELECT AVG(PrezzoUnitario) AS Expr1"
-        sql = sql & vbCrLf & "          FROM FE_Temp" & NomePc & " AS F2"
-        sql = sql & vbCrLf & "          WHERE (IdConto = F.IdConto)) AS Prezzo"
+        sql = sql & vbCrLf & " , AVG(PrezzoUnitario) AS Prezzo"
 
         sql = sql & vbCrLf & " , IdProgetto"
         sql = sql & vbCrLf & " , IdProgettoRendiconto"
