@@ -155,6 +155,8 @@ Partial Public Class ImportaFE
                 rrcd21.Close()
                 If Not IsNt(C_contoPag) Then DCBItem.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_contoPag)
                 DcConto.Text = CaricaValore("contatti", "NomeSocietà + ' ' + Badge", "idcontatto", C_ContattoPag)
+            Else
+                rrcd21.Close()
             End If
         Else
             DCBItem.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_contoPag)
