@@ -18,6 +18,7 @@ Partial Public Class ImportaFE
         Dim valuta_allot As Double
         Dim tasso As Double
         Dim IdProgRend As Double
+        Dim InTransazione As Boolean
 
         If IsNothing.IsNt(id_SedeGlobale) Then IdSedeGlobal()
 
@@ -42,8 +43,10 @@ Partial Public Class ImportaFE
         C_Description = Strings.Left("Saldo Fatt." & C_NomeSocietà & " Fatt." & rrcd0.Fields("Numero").Value & " " & DataDoc.Text, 60)
 
 
-        ' This recordset is opened only to append the two lines. Each AddNew is committed by its
-        ' own Update.
+        ' This recordset is opened only to append the two lines. Each AddNew is saved by its
+        ' own Update, and both lines are committed together in one transaction.
+        CN.BeginTrans()
+        InTransazione = True
         rrcd4.Open("select * from partitadoppia where idtransazione =0", CN, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         rrcd4.AddNew()
         rrcd4.Fields("dataTransazione").Value = DataPag.Text
@@ -153,7 +156,7 @@ Seguita:
 
         rrcd4.Fields("TassoCambio").Value = 1 / tasso
 
-        ' The first line is committed before the second AddNew starts.
+        ' The first line is saved before the second AddNew starts.
         rrcd4.Update()
 
 
@@ -229,6 +232,8 @@ Seguita:
         rrcd4.Fields("TassoCambio").Value = 1 / tasso
 
         rrcd4.Update()
+        CN.CommitTrans()
+        InTransazione = False
         rrcd4.Close()
         rrcd0.Close()
 
@@ -251,12 +256,15 @@ Seguita:
         CN.Execute(sql)
 
         Exit Sub
-' After an error is shown and the command logged, Resume Next continues with the following
-' statement. The remaining steps still run.
+' After an error is shown and the command logged, any open transaction is rolled back and the
+' routine stops. The remaining steps do not run.
 Errore:
         MsgBox(Err.Description)
         SalvaInTxtComando(sql)
-        Resume Next
+        If InTransazione Then CN.RollbackTrans()
+        Call Close_rrcd()
+        Me.Cursor = System.Windows.Forms.Cursors.Default
+        Exit Sub
     End Sub
     ''' <summary>
     ''' This lists the lines of transaction N_transizioneRipartita for the current sede whose
@@ -389,7 +397,7 @@ Errore:
         ' With a row id, Yes opens M_Partitadoppia_Ripartisci and No opens m_Ripartisci. Without
         ' one, only m_Ripartisci opens.
         If Not IsNothing.IsNt(Id_Transazione) Then
-            If MsgBox(S_AskDistrRiga(), MsgBoxStyle.Critical + MsgBoxStyle.YesNo + MsgBoxStyle.Question) = MsgBoxResult.No Then
+            If MsgBox(S_AskDistrRiga(), MsgBoxStyle.YesNo + MsgBoxStyle.Question) = MsgBoxResult.No Then
                 TreatForms.LoadForm("m_Ripartisci", True)
             Else
                 TreatForms.LoadForm("M_Partitadoppia_Ripartisci", True)
