@@ -441,7 +441,6 @@ Errore:
         End If
 
         If IsDate(Data_report.Text) = False Or Data_report.Text = System.DateTime.Today Then Data_report.Text = Data.Text
-        Data_report.Text = C_Data
         With Data_report
             .Select(0, Len(.Text))
         End With
