@@ -15,6 +15,8 @@ Public Class Connection
     Public Property CursorLocation As CursorLocationEnum = CursorLocationEnum.adUseServer
 
     Friend Sql As SqlConnection
+    ''' <summary>The transaction BeginTrans opened, which every command joins until CommitTrans or RollbackTrans.</summary>
+    Friend Tran As SqlTransaction
     Friend AccessFile As String
     ''' <summary>The recordsets opened on it, which Close closes too.</summary>
     Friend ReadOnly Recordsets As New List(Of WeakReference)
@@ -64,6 +66,36 @@ Public Class Connection
         AccessFile = Nothing
         If Sql IsNot Nothing Then Sql.Dispose()
         Sql = Nothing
+        Tran = Nothing
+    End Sub
+
+    Public Function BeginTrans() As Integer
+        If Sql Is Nothing Then Throw AdoError.Create(AdoError.ObjectClosed)
+        Try
+            Tran = Sql.BeginTransaction()
+        Catch ex As Exception
+            Throw AdoError.From(ex)
+        End Try
+        Return 1
+    End Function
+
+    Public Sub CommitTrans()
+        EndTrans(True)
+    End Sub
+
+    Public Sub RollbackTrans()
+        EndTrans(False)
+    End Sub
+
+    Private Sub EndTrans(commit As Boolean)
+        If Tran Is Nothing Then Throw AdoError.Create(AdoError.Failed, "No transaction is active.")
+        Try
+            If commit Then Tran.Commit() Else Tran.Rollback()
+        Catch ex As Exception
+            Throw AdoError.From(ex)
+        Finally
+            Tran = Nothing
+        End Try
     End Sub
 
     ''' <summary>Runs CommandText; a statement that gives rows returns them as an open Recordset,
@@ -78,7 +110,7 @@ Public Class Connection
     Friend Function NewCommand(text As String, timeout As Integer) As SqlCommand
         If State = ObjectStateEnum.adStateClosed Then Throw AdoError.Create(AdoError.ObjectClosed)
         If Sql Is Nothing Then Throw AdoError.Create(AdoError.Failed, "The Microsoft Access database engine is not available here (" & AccessFile & ").")
-        Return New SqlCommand(text, Sql) With {.CommandTimeout = timeout}
+        Return New SqlCommand(text, Sql, Tran) With {.CommandTimeout = timeout}
     End Function
 
     ''' <summary>Splits key=value pairs (values may be quoted) under normalised key names.</summary>

@@ -45,6 +45,13 @@ Public Enum ExecuteOptionEnum
     adExecuteNoRecords = 128
 End Enum
 
+Public Enum EditModeEnum
+    adEditNone = 0
+    adEditInProgress = 1
+    adEditAdd = 2
+    adEditDelete = 4
+End Enum
+
 Public Enum ObjectStateEnum
     adStateClosed = 0
     adStateOpen = 1

@@ -249,6 +249,13 @@ Public Class Recordset
         End Get
     End Property
 
+    Public ReadOnly Property EditMode As EditModeEnum
+        Get
+            CheckOpen()
+            Return If(mNew IsNot Nothing, EditModeEnum.adEditAdd, If(mEdited.Count > 0, EditModeEnum.adEditInProgress, EditModeEnum.adEditNone))
+        End Get
+    End Property
+
     Private Sub CheckOpen()
         If Not mOpen Then Throw AdoError.Create(AdoError.ObjectClosed)
     End Sub
