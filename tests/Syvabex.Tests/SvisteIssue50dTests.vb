@@ -30,11 +30,12 @@ Public Class SvisteIssue50dTests
     End Function
 
     ''' <summary>One line of the open invoice, as IvaTests.Registra types it: treatment, account,
-    ''' description, currency, the deposit amount and Enter (Yes to saving a balanced invoice).</summary>
+    ''' description, currency, the deposit amount and Enter (Yes to saving the invoice, which the
+    ''' VAT line CaricaIva adds to a taxable line balances).</summary>
     Private Sub Riga(f As Form, trattamento As Integer, conto As Integer, importo As String)
         Passo("Scegli", f, "DCIvaTrattamento", trattamento)
         Azienda.ModaliChiuse(Sub() Azienda.Evento(Azienda.Controllo(Of ComboBox)(f, "DCBItem"), "OnEnter", EventArgs.Empty))
-        If conto <> 0 Then Passo("Scegli", f, "DCBItem", conto)
+        Passo("Scegli", f, "DCBItem", conto)
         Azienda.Controllo(Of TextBox)(f, "DescrizioneRiga").Text = "Fattura F-15"
         Passo("Scegli", f, "DataCombo3", 1001)
         Dim box = Azienda.Controllo(Of TextBox)(f, "Eurodepositi")
@@ -47,7 +48,7 @@ Public Class SvisteIssue50dTests
     <Fact>
     Public Sub LaFatturaRegistrataPortaLaValutaDelReport()
         Passo("ImpostaRegistrazione")
-        Passo("Registra", "A", 7, New Object()() {New Object() {Tr("TrTotale"), Nothing, "Europrelievi", "122"}, New Object() {Tr("TrImponibile"), 500, "Eurodepositi", "100"}, New Object() {Tr("TrIva"), Nothing, "Eurodepositi", "22"}})
+        Passo("Registra", "A", 7, New Object()() {New Object() {Tr("TrTotale"), Nothing, "Europrelievi", "122"}, New Object() {Tr("TrImponibile"), 500, "Eurodepositi", "100"}})
         Assert.Equal({"Euro", "Euro", "Euro"}, Azienda.Sql(Ditta.Db, "SELECT IsoValuta FROM partitadoppia").Rows.Cast(Of DataRow).Select(Function(r) If(IsDBNull(r(0)), "", CStr(r(0)))).ToArray())
     End Sub
 
@@ -65,7 +66,6 @@ Public Class SvisteIssue50dTests
         End Try
         Azienda.Controllo(Of TextBox)(f, "TassoCambio").Text = "1,00"
         Riga(f, Tr("TrImponibile"), 500, "100")
-        Riga(f, Tr("TrIva"), 0, "22")
         Assert.Equal(3, Azienda.Sql(Ditta.Db, "SELECT IdConto FROM partitadoppia").Rows.Count)
     End Sub
 
