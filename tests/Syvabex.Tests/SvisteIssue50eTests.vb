@@ -16,14 +16,15 @@ Public Class SvisteIssue50eTests
         Me.Ditta = ditta
         ditta.Apri()
         Azienda.Campo("AbilitazioneUtente", "AB_Iva") = True
+        Azienda.Campo("AbilitazioneUtente", "AB_Inserisci") = True
         Azienda.ModaliChiuse(Sub() Azienda.Chiama("TreatForms", "LoadForm", "avvio_1", True))
         For Each t In {"partitadoppia", "IvaSezionale", "IvaTrattamento", "IvaTipoTrattamento", "contatti", "LiquidazioneIva", "IvaMensile"}
             Dati("DELETE FROM " & t)
         Next
         ' Register 1, monthly, printed in final up to January 2024 with 5 invoices on 2 pages.
         Dati("INSERT INTO IvaSezionale (id, idSede, descrizione, Liquidazione, Intra, UltimaDataAcquisti, UltimaDataAcquistiR, UltimaDataVendite, UltimaDataVenditeR, UltimoProgressivoAcquisti, UltimoProgressivoVendite, UltimaPaginaAcquisti, UltimaPaginaVendite) VALUES (1, 1, @p0, 1, 0, @p1, @p1, @p1, @p1, 5, 0, 2, 0)", "Acquisti", #1/31/2024#)
-        Dati("SET IDENTITY_INSERT IvaTrattamento ON; INSERT INTO IvaTrattamento (IdAutoNumber, Sigla, Tipo, Descrizione) VALUES (1, 'TF', 1, @p0); SET IDENTITY_INSERT IvaTrattamento OFF", "Totale fattura")
-        Dati("INSERT INTO IvaTrattamento (Sigla, Tipo, Aliquota, Descrizione, DetrazioneIva, QuotaDetrazione) VALUES ('22', 2, 22, @p0, 1, 100), ('IVA', 99, 22, @p1, 1, 100)", "Imponibile 22%", "Iva")
+        ' The treatments: 1 the invoice total, 2 the taxable amount at 22% (the standard one), 3 its VAT.
+        Dati("SET IDENTITY_INSERT IvaTrattamento ON; INSERT INTO IvaTrattamento (IdAutoNumber, Sigla, Tipo, Aliquota, Descrizione, DetrazioneIva, QuotaDetrazione) VALUES (1, 'TF', 1, NULL, @p0, NULL, NULL), (2, '22', 2, 22, @p1, 1, 100), (3, 'IVA', 99, 22, @p2, 1, 100); SET IDENTITY_INSERT IvaTrattamento OFF", "Totale fattura", "Imponibile 22%", "Iva")
         Dati("INSERT INTO IvaTipoTrattamento (Sigla, Tipo, Descrizione, DetrazioneIva) VALUES ('TF', 1, @p0, 0), ('IMP', 2, @p1, 1), ('IVA', 99, @p2, 1)", "Totale", "Imponibile", "Iva")
         Dati("INSERT INTO contatti (IdContatto, NomeSocietà) VALUES (7, @p0)", "Fornitore Uno")
     End Sub
@@ -85,5 +86,58 @@ Public Class SvisteIssue50eTests
         Dim r = Azienda.Sql(Ditta.Db, "SELECT UltimaDataAcquistiR, UltimoProgressivoAcquisti, UltimaPaginaAcquisti FROM IvaSezionale WHERE id = 1").Rows(0)
         Assert.True(#2/29/2024# = CDate(r(0)), CStr(r(0)) & " / " & String.Join("|", messaggi))
         Assert.Equal({5, 2}, {CInt(r(1)), CInt(r(2))})
+    End Sub
+
+    Private Shared Sub Scegli(f As Form, nome As String, valore As Integer)
+        Dim c = Azienda.Controllo(Of ComboBox)(f, nome)
+        Azienda.ModaliChiuse(Sub() Azienda.Evento(c, "OnEnter", EventArgs.Empty))
+        c.SelectedIndex = Enumerable.Range(0, c.Items.Count).First(Function(k) CInt(CType(c.Items(k), DataRowView)(c.ValueMember)) = valore)
+        Azienda.ModaliChiuse(Sub() Azienda.Evento(c, "OnSelectionChangeCommitted", EventArgs.Empty))
+    End Sub
+
+    ''' <summary>An intra-EU purchase typed as IvaIntraTests types it, of 10,01 at 22%: its VAT is
+    ''' 2,2022, so 2,20, and the invoice of 12,21 balances and is saved with 2,20 of VAT on both the
+    ''' purchase and the self-invoice.</summary>
+    <Fact>
+    Public Sub LAcquistoIntraCalcolaLIvaArrotondataAlCentesimo()
+        Dati("UPDATE IvaSezionale SET Intra = 1, UltimaFatturaAcquisti = 0, UltimaFatturaVendite = 0; UPDATE IvaTrattamento SET DetrazioneIva = 0 WHERE Tipo = 2; DELETE FROM ivaTabellaContiUtili; DELETE FROM tipoanagrafica")
+        Dati("INSERT INTO Valute (ID, Descrizione) VALUES (1001, @p0); INSERT INTO elencosedi (IdSede, Città) VALUES (1, @p1)", "Euro", "Roma")
+        Dati("INSERT INTO progetti (ID, TitoloBreve, IdSede, Chiuso, IdValutaReport) VALUES (10000001, @p0, 1, 0, 1001)", "ONG")
+        For Each c In {({400, "Fornitori UE", "D.7.1", 3}), ({500, "Acquisti", "B.7.1", 4}), ({600, "Iva a credito", "C.II.5", 2}), ({610, "Iva a debito", "D.12.1", 3})}
+            Dati("INSERT INTO conti (IdConto, NomeConto, ContoReport, IdProgetto, IdMastro) VALUES (@p0, @p1, @p2, 10000001, @p3)", c)
+        Next
+        Dati("INSERT INTO tipoanagrafica (IdTipoAnagrafica, TipoAnagrafe, IDConto) VALUES (10, @p0, 400); UPDATE contatti SET IdTipoAnagrafica = 10", "Fornitori UE")
+        Dati("INSERT INTO ivaTabellaContiUtili (id, idconto, idconto1) VALUES (1, 600, 600), (2, 610, 610)")
+        Azienda.ModaliChiuse(Sub() Azienda.Chiama("CreaViewes_14", "CreaTutte"))
+        Azienda.ModaliChiuse(Sub() Azienda.Controllo(Of Button)(Azienda.Maschera("Avvio_1"), "Command14").PerformClick())
+        Azienda.ModaliChiuse(Sub() Azienda.Controllo(Of Button)(Azienda.Maschera("Avvio_Iva"), "Button2").PerformClick())
+        Dim f = Azienda.Maschera("I_IvaIntra")
+        Azienda.Controllo(Of ComboBox)(f, "Combo4").SelectedItem = "A"
+        Azienda.ModaliChiuse(Sub() Azienda.Evento(Azienda.Controllo(Of ComboBox)(f, "Combo4"), "OnLeave", EventArgs.Empty))
+        Scegli(f, "DCSezionale", 1)
+        For Each b In {"Data", "Data_report", "DataFattura"}
+            Azienda.Controllo(Of TextBox)(f, b).Text = "15/03/2024"
+        Next
+        Scegli(f, "ComboSede", 1)
+        Scegli(f, "DataCombo2", 7)
+        Azienda.Controllo(Of TextBox)(f, "NumeroFattura").Text = "F-16"
+        Dim messaggi As New List(Of String)
+        Using New Threading.Timer(Sub()
+                                      Console.Error.WriteLine("I_IvaIntra: the save did not end")
+                                      Environment.Exit(1)
+                                  End Sub, Nothing, 120000, Threading.Timeout.Infinite)
+            For Each riga In {({1, 0, "Europrelievi", "12,21"}), ({2, 500, "Eurodepositi", "10,01"})}
+                Scegli(f, "DCIvaTrattamento", CInt(riga(0)))
+                Azienda.ModaliChiuse(Sub() Azienda.Evento(Azienda.Controllo(Of ComboBox)(f, "DCBItem"), "OnEnter", EventArgs.Empty))
+                If CInt(riga(1)) > 0 Then Scegli(f, "DCBItem", CInt(riga(1)))
+                Azienda.Controllo(Of TextBox)(f, "DescrizioneRiga").Text = "Fattura F-16"
+                Scegli(f, "DataCombo3", 1001)
+                Dim box = Azienda.Controllo(Of TextBox)(f, CStr(riga(2)))
+                box.Text = CStr(riga(3))
+                messaggi.AddRange(Azienda.ModaliChiuse(Sub() Azienda.Evento(box, "OnKeyPress", New KeyPressEventArgs(ChrW(13))), DialogResult.Yes))
+            Next
+        End Using
+        Dim iva = Function(t As String) Azienda.Sql(Ditta.Db, "SELECT EuroDepositi + EuroPrelievi FROM " & t & " WHERE NumeroTransazione = 1 AND IdConto IN (600, 610)").Rows.Cast(Of DataRow).Select(Function(r) CDec(r(0))).ToArray()
+        Assert.True({2.2D}.SequenceEqual(iva("partitadoppia")) AndAlso {2.2D}.SequenceEqual(iva("partitadoppiaIntra")), String.Join(" | ", messaggi))
     End Sub
 End Class
