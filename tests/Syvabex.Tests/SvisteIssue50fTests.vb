@@ -141,3 +141,110 @@ Public Class SvisteIssue50fTests
         Assert.Equal("05428 11101 000000123456", String.Join(" ", CType(Assert.Single(banca.Rows), DataRow).ItemArray.Select(Function(o) Convert.ToString(o))))
     End Sub
 End Class
+
+''' <summary>Issue 50's mends of the VAT invoice edit (Avvio_Iva > Command2, I_Iva_Modifica and
+''' I_Iva_ModificaModifica) on a company made on the stand-in, through the forms' own code.</summary>
+Public Class SvisteIssue50fIvaTests
+    Implements IClassFixture(Of Azienda), IDisposable
+
+    Private ReadOnly Ditta As Azienda
+
+    Public Sub New(ditta As Azienda)
+        Me.Ditta = ditta
+        ditta.Apri()
+        Azienda.Campo("AbilitazioneUtente", "AB_Iva") = True
+        Azienda.Campo("AbilitazioneUtente", "AB_Inserisci") = True
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Azienda.ChiudiForm()
+    End Sub
+
+    Private Sub Dati(testo As String, ParamArray valori() As Object)
+        Azienda.Sql(Ditta.Db, testo, valori)
+    End Sub
+
+    Private Shared Sub Scegli(f As Form, nome As String, valore As Integer)
+        Dim c = Azienda.Controllo(Of ComboBox)(f, nome)
+        Azienda.ModaliChiuse(Sub() Azienda.Evento(c, "OnEnter", EventArgs.Empty))
+        c.SelectedIndex = Enumerable.Range(0, c.Items.Count).First(Function(k) CInt(CType(c.Items(k), DataRowView)(c.ValueMember)) = valore)
+        Azienda.ModaliChiuse(Sub() Azienda.Evento(c, "OnSelectionChangeCommitted", EventArgs.Empty))
+    End Sub
+
+    Private Function Righe(tabella As String) As String()
+        Return Azienda.Sql(Ditta.Db, "SELECT NumeroTransazione, IdConto, TipoIva, EuroDepositi, EuroPrelievi FROM " & tabella & " ORDER BY NumeroTransazione, IdConto").Rows.Cast(Of DataRow).Select(Function(r) String.Join(" ", r.ItemArray.Select(Function(o) Convert.ToString(o)))).ToArray()
+    End Function
+
+    ''' <summary>The intra-EU purchase F-15 (100 + 22% VAT from EU supplier 7) registered as in
+    ''' IvaIntraTests, then opened for edit (type A, the intra register, the invoice's row
+    ''' double-clicked, Edit) and saved again unchanged (Command1, Yes): its self-invoice lines are
+    ''' written to partitadoppiaIntra again (that table has no NrPr, IDPagamento or Badge column,
+    ''' whose copies the save skips).</summary>
+    <Fact>
+    Public Sub LAcquistoIntraModificatoRestaNelRegistroIntra()
+        Dati("DELETE FROM ivaTabellaContiUtili; DELETE FROM tipoanagrafica")
+        Dati("INSERT INTO IvaSezionale (id, idSede, descrizione, Liquidazione, Intra, UltimaDataAcquisti, UltimaDataAcquistiR, UltimaDataVendite, UltimaDataVenditeR, UltimaFatturaAcquisti, UltimaFatturaVendite) VALUES (1, 1, @p0, 1, 1, @p1, @p1, @p1, @p1, 0, 0)", "Intra", #12/31/2023#)
+        Dati("SET IDENTITY_INSERT IvaTrattamento ON; INSERT INTO IvaTrattamento (IdAutoNumber, Sigla, Tipo, Descrizione) VALUES (1, 'TF', 1, @p0); SET IDENTITY_INSERT IvaTrattamento OFF", "Totale fattura")
+        Dati("INSERT INTO IvaTrattamento (Sigla, Tipo, Aliquota, Descrizione, DetrazioneIva, QuotaDetrazione) VALUES ('22', 2, 22, @p0, 0, 100), ('IVA', 99, 22, @p1, 1, 100)", "Imponibile 22%", "Iva detraibile")
+        Dati("INSERT INTO IvaTipoTrattamento (Sigla, Tipo, Descrizione) VALUES ('TF', 1, @p0), ('IMP', 2, @p1), ('IVA', 99, @p2)", "Totale", "Imponibile", "Iva")
+        Dati("INSERT INTO Valute (ID, Descrizione) VALUES (1001, @p0)", "Euro")
+        Dati("INSERT INTO elencosedi (IdSede, Città) VALUES (1, @p0)", "Roma")
+        Dati("INSERT INTO progetti (ID, TitoloBreve, IdSede, Chiuso, IdValutaReport, IdDataBilancio) VALUES (10000001, @p0, 1, 0, 1001, @p1)", "ONG", #12/31/2023#)
+        For Each c In {({400, "Fornitori UE", "D.7.1", 3}), ({500, "Acquisti", "B.7.1", 4}), ({600, "Iva a credito", "C.II.5", 2}), ({610, "Iva a debito", "D.12.1", 3})}
+            Dati("INSERT INTO conti (IdConto, NomeConto, ContoReport, IdProgetto, IdMastro) VALUES (@p0, @p1, @p2, 10000001, @p3)", c)
+        Next
+        Dati("INSERT INTO tipoanagrafica (IdTipoAnagrafica, TipoAnagrafe, IDConto) VALUES (10, @p0, 400)", "Fornitori UE")
+        Dati("INSERT INTO contatti (IdContatto, NomeSocietà, IdTipoAnagrafica) VALUES (7, @p0, 10)", "Fornitore UE")
+        Dati("INSERT INTO ivaTabellaContiUtili (id, idconto, idconto1) VALUES (1, 600, 600), (2, 610, 610)")
+        Azienda.ModaliChiuse(Sub() Azienda.Chiama("CreaViewes_14", "CreaTutte"))
+        Azienda.ModaliChiuse(Sub() Azienda.Chiama("TreatForms", "LoadForm", "avvio_1", True))
+        Azienda.ModaliChiuse(Sub() Azienda.Controllo(Of Button)(Azienda.Maschera("Avvio_1"), "Command14").PerformClick())
+        Azienda.ModaliChiuse(Sub() Azienda.Controllo(Of Button)(Azienda.Maschera("Avvio_Iva"), "Button2").PerformClick())
+        Dim f = Azienda.Maschera("I_IvaIntra")
+        Dim tipi = Azienda.Controllo(Of ComboBox)(f, "Combo4")
+        tipi.SelectedItem = "A"
+        Azienda.ModaliChiuse(Sub() Azienda.Evento(tipi, "OnLeave", EventArgs.Empty))
+        Scegli(f, "DCSezionale", 1)
+        For Each b In {"Data", "Data_report", "DataFattura"}
+            Azienda.Controllo(Of TextBox)(f, b).Text = "15/03/2024"
+        Next
+        Scegli(f, "ComboSede", 1)
+        Scegli(f, "DataCombo2", 7)
+        Azienda.Controllo(Of TextBox)(f, "NumeroFattura").Text = "F-15"
+        Dim messaggi As New List(Of String)
+        Using New Threading.Timer(Sub()
+                                      Console.Error.WriteLine("I_Iva_Modifica: a save did not end")
+                                      Environment.Exit(1)
+                                  End Sub, Nothing, 240000, Threading.Timeout.Infinite)
+            For Each riga In {({1, 0, "Europrelievi", "122"}), ({2, 500, "Eurodepositi", "100"})}
+                Scegli(f, "DCIvaTrattamento", CInt(riga(0)))
+                Azienda.ModaliChiuse(Sub() Azienda.Evento(Azienda.Controllo(Of ComboBox)(f, "DCBItem"), "OnEnter", EventArgs.Empty))
+                If CInt(riga(1)) > 0 Then Scegli(f, "DCBItem", CInt(riga(1)))
+                Azienda.Controllo(Of TextBox)(f, "DescrizioneRiga").Text = "Fattura F-15"
+                Scegli(f, "DataCombo3", 1001)
+                Dim box = Azienda.Controllo(Of TextBox)(f, CStr(riga(2)))
+                box.Text = CStr(riga(3))
+                messaggi.AddRange(Azienda.ModaliChiuse(Sub() Azienda.Evento(box, "OnKeyPress", New KeyPressEventArgs(ChrW(13))), DialogResult.Yes))
+            Next
+            Assert.Equal({"1 400 V 122,00 0,00", "1 500 V 0,00 100,00", "1 610 V 0,00 22,00"}, Righe("partitadoppiaIntra"))
+            ' The books' locked date: 31/12/2023 (the registration's counter row carries 31/12/2024).
+            Dati("UPDATE contatorepd SET iddate = @p0", #12/31/2023#)
+            Azienda.ModaliChiuse(Sub() f.Close())
+            Azienda.ModaliChiuse(Sub() Azienda.Controllo(Of Button)(Azienda.Maschera("Avvio_Iva"), "Command2").PerformClick())
+            Dim m = Azienda.Maschera("I_Iva_Modifica")
+            Dim tipo = Azienda.Controllo(Of ComboBox)(m, "Combo4")
+            tipo.SelectedItem = "A"
+            Azienda.ModaliChiuse(Sub() Azienda.Evento(tipo, "OnLeave", EventArgs.Empty))
+            Scegli(m, "DCSezionale", 1)
+            messaggi.AddRange(Azienda.ModaliChiuse(Sub() Azienda.Evento(Azienda.Controllo(Of TextBox)(m, "Numero_Ricerca"), "OnKeyPress", New KeyPressEventArgs(ChrW(13)))))
+            Dim elenco = Azienda.Controllo(Of DataGridView)(m, "DataGrid1")
+            elenco.CurrentCell = elenco.Rows(0).Cells(2)
+            messaggi.AddRange(Azienda.ModaliChiuse(Sub() Azienda.Evento(elenco, "OnDoubleClick", EventArgs.Empty)))
+            messaggi.AddRange(Azienda.ModaliChiuse(Sub() Azienda.Controllo(Of Button)(m, "Command2").PerformClick()))
+            Dim mm = Azienda.Maschera("I_Iva_ModificaModifica")
+            messaggi.AddRange(Azienda.ModaliChiuse(Sub() Azienda.Controllo(Of Button)(mm, "Command1").PerformClick(), DialogResult.Yes))
+        End Using
+        Assert.True({"1 400 V 122,00 0,00", "1 500 V 0,00 100,00", "1 610 V 0,00 22,00"}.SequenceEqual(Righe("partitadoppiaIntra")), String.Join(" | ", Righe("partitadoppiaIntra")) & " / " & String.Join(" | ", messaggi))
+        Assert.Equal({"1 400 A 0,00 122,00", "1 500 A 100,00 0,00", "1 600 A 22,00 0,00", "2 400  22,00 0,00", "2 610  0,00 22,00"}, Righe("partitadoppia"))
+    End Sub
+End Class
