@@ -247,4 +247,23 @@ Public Class SvisteIssue50fIvaTests
         Assert.True({"1 400 V 122,00 0,00", "1 500 V 0,00 100,00", "1 610 V 0,00 22,00"}.SequenceEqual(Righe("partitadoppiaIntra")), String.Join(" | ", Righe("partitadoppiaIntra")) & " / " & String.Join(" | ", messaggi))
         Assert.Equal({"1 400 A 0,00 122,00", "1 500 A 100,00 0,00", "1 600 A 22,00 0,00", "2 400  22,00 0,00", "2 610  0,00 22,00"}, Righe("partitadoppia"))
     End Sub
+
+    ''' <summary>In English the edit's invoice types are C, P, PD, S and PS, the letters its handlers
+    ''' turn into A, AR, V and VR: PD picked lists the purchase credit notes (AR).</summary>
+    <Fact>
+    Public Sub InIngleseLaModificaOffreNoteDiCreditoDAcquistoEDiVendita()
+        Dim lingua = Azienda.Campo("ModuleTraduzioni", "Id_LinguaClient")
+        Azienda.Campo("ModuleTraduzioni", "Id_LinguaClient") = "EN"
+        Try
+            Azienda.ModaliChiuse(Sub() Azienda.Chiama("TreatForms", "LoadForm", "Avvio_Iva", True))
+            Azienda.ModaliChiuse(Sub() Azienda.Controllo(Of Button)(Azienda.Maschera("Avvio_Iva"), "Command2").PerformClick())
+            Dim tipo = Azienda.Controllo(Of ComboBox)(Azienda.Maschera("I_Iva_Modifica"), "Combo4")
+            Assert.Equal({"C", "P", "PD", "S", "PS"}, tipo.Items.Cast(Of Object).Select(Function(x) CStr(x)).ToArray())
+            tipo.SelectedItem = "PD"
+            Azienda.ModaliChiuse(Sub() Azienda.Evento(tipo, "OnLeave", EventArgs.Empty))
+            Assert.Equal("AR", CStr(Azienda.Campo("VariabiliComuni", "C_TipoIva")))
+        Finally
+            Azienda.Campo("ModuleTraduzioni", "Id_LinguaClient") = lingua
+        End Try
+    End Sub
 End Class
