@@ -99,11 +99,11 @@ Public Class ModuliUniversaliTests
 
         Chiama("ModUpdateDb", "AlterTable4Ets")
 
-        ' After each Delete the next MoveNext lands on the row that followed the deleted one, so
-        ' the second row of each project goes and the loop ends on the last row; the project with
-        ' one row is not read.
+        ' After each Delete the MoveNext lands on the row that followed the deleted one, which is
+        ' compared in turn, so each project keeps only its lowest area; the project with one row
+        ' is not read.
         Dim t = Sql(db, "SELECT Idprogetto, IdAreaBil FROM AreaBilProgetti ORDER BY Idprogetto, IdAreaBil")
         Dim resto = t.Rows.Cast(Of DataRow).Select(Function(r) r(0) & "." & r(1)).ToArray()
-        Assert.Equal({"1.1", "1.3", "2.1", "3.1", "3.3"}, resto)
+        Assert.Equal({"1.1", "2.1", "3.1"}, resto)
     End Sub
 End Class
