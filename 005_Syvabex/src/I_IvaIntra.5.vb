@@ -28,12 +28,12 @@ Partial Friend Class I_IvaIntra
         DCSezionale.Text = CaricaValoriControlli.CaricaValore("ivasezionale", "LEFT(CAST(id AS NVARChar(18)), 2) + ' ' + descrizione  as descrizione", "id", Sezionale_Iva)
         C_ProgettoRendiconto = 10000001
 
-        ' The two codes depend on the client language: P/PR for English, A/AR for any other
+        ' The two codes depend on the client language: P/PD for English, A/AR for any other
         ' language.
         If Id_LinguaClient = "EN" Then
             With Combo4
                 .Items.Add("P")
-                .Items.Add("PR")
+                .Items.Add("PD")
             End With
 
         Else
@@ -128,7 +128,7 @@ Partial Friend Class I_IvaIntra
             CaricaValoriControlli.CaricaCB(ComboBox1, "SELECT Idpagamento, Descrizione From condizionipagamento ORDER BY  Descrizione", "Descrizione", "Idpagamento")
 
             On Error Resume Next
-            DataCombo2.Text = CaricaValoriControlli.CaricaValore("contatti", "nomesocietà", "idcontatto", C_Contatto)
+            DataCombo2.Text = CaricaValoriControlli.CaricaValore("contatti", "NomeSocietà + ' ' + Badge", "idcontatto", C_Contatto)
             ComboBox1.Text = CaricaValoriControlli.CaricaValore("condizionipagamento ", "Descrizione", "Idpagamento", C_Pagamento)
 
 
