@@ -23,21 +23,20 @@ Module ApriOutlook
             strMailTo = strMailTo & "&bcc=" & sCcn
         End If
         If Not IsNt(sSubject) Then
-            strMailTo = strMailTo & "&subject=" & Uri.EscapeDataString(sSubject)
+            strMailTo = strMailTo & "&subject=" & sSubject
         End If
         ' Add an Alternative way to Send the attachement
         If IsNt(NomeAttach) = False Then
             sBody = sBody & vbCrLf & NomeAttach
         End If
         If IsNt(sBody) = False Then
-            strMailTo = strMailTo & "&body=" & Uri.EscapeDataString(sBody)
+            strMailTo = strMailTo & "&body=" & sBody
         End If
         If IsNt(NomeAttach) = False Then
-            strMailTo = strMailTo & "&Attachement=" & Uri.EscapeDataString(NomeAttach)
+            strMailTo = strMailTo & "&Attachement=" & NomeAttach
         End If
         'Open Mail
         lRet = ShellExecute(hWnd, "open", strMailTo, vbNullString, vbNullString, 2)
-        If lRet > 32 Then SendEmail = True
         Exit Function
 ErrorHandler:
         MsgBox(Err.Description)

@@ -21,11 +21,10 @@ Module CaricaValoriControlli
         Apici = Grid.ColumnCount - 1
         For J = 0 To Apici
 
-            If Grid.Columns(J).Name = Chiave Then
+            If Grid.Columns(J).ToString = "spunta" Then
                 Exit For
             End If
         Next J
-        If J > Apici Then J = 0
         TrovaColonnaNome = J
 
     End Function
@@ -830,6 +829,7 @@ Uscita:
         CaricaValoreDBTemp = ""
         Dim CnDbTemp As New ADODB.Connection
 
+        CnDbTemp.Open(ConnServer & "DATABase=" & NomeDbT)
         Err.Clear()
         If IsNt(Campo) = True Then
             Exit Function
@@ -844,7 +844,6 @@ Uscita:
         If IsNt(Codice) = True Then
             Exit Function
         End If
-        CnDbTemp.Open(ConnServer & "DATABase=" & NomeDbT)
         Dim Rs As New ADODB.Recordset
         Dim Stringa As String
 
@@ -866,10 +865,7 @@ Uscita:
 
 Fine:
         MsgBox(Err.Description)
-        Resume Uscita
-Uscita:
-        On Error Resume Next
-        CnDbTemp.Close()
+        Resume Next
     End Function
     Public Function CaricaValoreZero(ByRef Sorgente As String, ByRef NomeCampo As String, ByRef Codice As String, ByRef Campo As Double) As String
         CaricaValoreZero = ""

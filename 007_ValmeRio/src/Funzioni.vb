@@ -287,7 +287,7 @@ L1:
 				
 			Rs.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 			
-			If  Not Rs.EOF AndAlso Not IsNt(Rs.Fields("InfoEuro").Value) Then
+			If  Not Rs.EOF And Not IsNt(Rs.Fields("InfoEuro").Value) Then
 				ProgettoInforEuro = True
 			End If
 			
@@ -569,7 +569,9 @@ L1:
                     Exit Function
                 End If
 
-                If IsNt(Rp.Fields("iddate").Value) Then
+                DataReport = Rp.Fields("iddate").Value
+
+                If IsNt(DataReport) Then
                 Else
                     ' A transaction on or before the project's date is refused.
                     If CDate(Rs.Fields("dataTransazione").Value) <= CDate(Rp.Fields("iddate").Value) Then

@@ -396,7 +396,7 @@ Dim RR As ADODB.Recordset
     RR = New ADODB.Recordset
 
 F_StatoContatto = 1
-If IsNt(C_Contatto) = True Then Exit Function
+If IsNt(Id_Progetto) = True Then Exit Function
     Ssql = "select * from contatti"
     Ssql = Ssql & " where idcontatto =" & NumeroSql(C_Contatto)
 

@@ -23,7 +23,7 @@ Module RicercaFiles
         On Error GoTo NOCancel
         CD.ShowDialog()
         Filename = CD.FileName
-        If nf <> 0 Then FileClose(nf)
+        FileClose(nf)
         LoadMdfControl = True
         Exit Function
 NOCancel:

@@ -165,7 +165,7 @@ Module ApriDbSede
 
         ' This uses Windows authentication against the local server name, not the string read from
         ' IndirizzoServerLocal.txt.
-        S_C_Temp = "Driver=SQL Server;Server=" & Nome_ServerLocal & ";UID=;PWD=;Trusted_Connection=yes;"
+        S_C_Temp = "Driver=SQL Server;Server=" & Nome_ServerLocal & ";UID=;PWD=;Thrusted connection=true;"
         S_C_Temp = S_C_Temp & "database=CoGeDatiTemp"
 
         On Error GoTo L0

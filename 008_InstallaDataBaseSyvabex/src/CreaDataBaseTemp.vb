@@ -59,7 +59,6 @@ Module CreaDataBaseTemp
     ''' </summary>
     Public Function IndirizzoDbSqlLocale() As String
         IndirizzoDbSqlLocale = ""
-        Stringa = ""
         ' Under this handler every failing statement is skipped and the next one runs, so the
         ' function can still return a value after an error.
         On Error GoTo errori

@@ -15,7 +15,6 @@ Module ModuloNomeUtente
         nLrgBfr = 255
         WNetGetUserA(cVar, NomeUtente1, nLrgBfr)
         ' Keeps the name up to the terminating Chr(0).
-        Dim PosNull As Integer = InStr(NomeUtente1, Chr(0))
-        If PosNull > 0 Then NomeUtente = Left(NomeUtente1, PosNull - 1) Else NomeUtente = ""
+        NomeUtente = Left(NomeUtente1, InStr(NomeUtente1, Chr(0)) - 1)
     End Function
 End Module

@@ -26,7 +26,6 @@ Module GestioneTxt
         End If
         rsDatabase.Close()
         rsDatabase = Nothing
-        miocnnMaster.Close()
 
 
         If Not IsNt(InStr(1, F_IndirizzoMdfMaster, "\")) Then

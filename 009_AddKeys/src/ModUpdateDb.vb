@@ -441,10 +441,10 @@ L0:
                     ' closes the recordset.
                     On Error GoTo L0
                     rrcd1.MoveNext()
-                Else
                     Idprogetto = rrcd1.Fields("idprogetto").Value
-                    rrcd1.MoveNext()
                 End If
+                Idprogetto = rrcd1.Fields("idprogetto").Value
+                rrcd1.MoveNext()
             End While
         End If
 L0:

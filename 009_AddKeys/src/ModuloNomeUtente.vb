@@ -38,8 +38,7 @@ Module ModuloNomeUtente
         WNetGetUserA("", sBuffer, lBuffLen)
         ' An empty device name asks for the current user; the name ends at the first null
         ' character.
-        Dim PosNull As Integer = InStr(sBuffer, vbNullChar)
-        If PosNull > 0 Then NomeUtente = Left(sBuffer, PosNull - 1) Else NomeUtente = ""
+        NomeUtente = Left(sBuffer, InStr(sBuffer, vbNullChar) - 1)
 
         Exit Function
 

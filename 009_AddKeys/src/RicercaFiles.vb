@@ -25,7 +25,7 @@ Open_File:
         CD.ShowDialog()
         Filename = CD.FileName
 
-        If Freefile1 <> 0 Then FileClose(Freefile1)
+        FileClose(Freefile1)
         LoadMdfControl = True
         Exit Function
 err_Open:
