@@ -115,14 +115,20 @@ Partial Module ImportaInHq1
             CnS.Close()
         Next PS
 
-        ' Logged once, after all countries, even if errors were shown along the way.
+        ' Logged once, after all countries, when no error stopped the import.
         AggiornaSynchro(IdSource, "Import in " & DbOut & " Buste Paga Loco - Conti di Base Oneri")
 
         Exit Sub
 ERRORE:
         MsgBox(Err.Description)
-        ' After an error the message is shown and execution goes on with the next statement, so
-        ' one failure does not stop the remaining records or countries.
-        Resume Next
+        ' After an error the message is shown and the import stops: the open recordsets and the
+        ' connection are closed, and no synchronisation record is written.
+        Resume ERR_CHIUDI
+ERR_CHIUDI:
+        On Error Resume Next
+        rrcd1.CancelUpdate()
+        rrcd1.Close()
+        rrcd0.Close()
+        CnS.Close()
     End Sub
 End Module

@@ -317,7 +317,14 @@ ERR_DB:
         Exit Sub
 ERR_DB:
         MsgBox(Err.Description)
-        Resume Next
+        Resume ERR_CHIUDI
+ERR_CHIUDI:
+        On Error Resume Next
+        rrcd1.CancelUpdate()
+        rrcd1.Close()
+        rrcd0.Close()
+        rrcd3.Close()
+        CnS.Close()
 
     End Sub
 
