@@ -310,15 +310,16 @@ Partial Module ImportaInHq1
             sSql = sSql & vbCrLf & ")"
 
             CreaEseguiSpImport(sSql)
-            ' There is no idsedelocale condition here. On each pass of the office loop, detail
-            ' rows of every office whose source header falls in the date range are removed from
-            ' DbSource.
+            ' The idsedelocale condition keeps this to the current office. On each pass of the
+            ' office loop, detail rows of that office whose source header falls in the date range
+            ' are removed from DbSource.
             sSql = "delete from [" & DbSource & "].[dbo].[bustedettaglio]"
             sSql = sSql & vbCrLf & " where " &
                 " Exists ( select idbusta  "
             sSql = sSql & vbCrLf & " from [" & DbSource & "].[dbo].[bustetesta]"
             sSql = sSql & vbCrLf & " where "
             sSql = sSql & vbCrLf & " idbusta = [" & DbSource & "].[dbo].[bustedettaglio].idbusta"
+            sSql = sSql & vbCrLf & " and idsedelocale  = " & C_Sede
             sSql = sSql & vbCrLf & " and "
 
             ' The source-side filter differs from the header filter. Office 1 and the coordinator
@@ -357,6 +358,7 @@ Partial Module ImportaInHq1
             sSql = sSql & vbCrLf & " from [" & DbSource & "].[dbo].[bustetesta]"
             sSql = sSql & vbCrLf & " where "
             sSql = sSql & vbCrLf & " idbusta = [" & DbSource & "].[dbo].[BustePagaIrpef].idbusta"
+            sSql = sSql & vbCrLf & " and idsedelocale  = " & C_Sede
             sSql = sSql & vbCrLf & " and "
 
             If Id_SedeGlobale = 1 Then
@@ -392,6 +394,7 @@ Partial Module ImportaInHq1
             sSql = sSql & vbCrLf & " from [" & DbSource & "].[dbo].[bustetesta]"
             sSql = sSql & vbCrLf & " where "
             sSql = sSql & vbCrLf & " idbusta = [" & DbSource & "].[dbo].[BusteTestaPagamento].idbusta"
+            sSql = sSql & vbCrLf & " and idsedelocale  = " & C_Sede
             sSql = sSql & vbCrLf & " and "
 
             If Id_SedeGlobale = 1 Then
