@@ -161,7 +161,7 @@ Partial Module ImportaInHq1
                 rrcd0.MoveFirst()
                 ImportaParziale.ProgressBar1.Value = CInt(ProgressL)
             End If
-            Do While rrcd0.EOF = False
+            Do While rrcd0.State = ObjectStateEnum.adStateOpen AndAlso rrcd0.EOF = False
                 sSql = "select * from "
                 sSql = sSql & vbCrLf & " BusteTestaPagamento"
                 sSql = sSql & vbCrLf & " where "
