@@ -334,7 +334,7 @@ errori:
             Ssql = Ssql & vbCrLf & " idsedelocale > 1"
         End If
         If F_Coordinamento(Id_SedeGlobale) And Not Id_SedeGlobale = Id_sede Then
-            Ssql = Ssql & vbCrLf & " where idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
+            Ssql = Ssql & vbCrLf & If(Id_SedeGlobale = 1, " and", " where") & " idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
         End If
 
         rrcd0.Open(Ssql, CnS, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
@@ -360,10 +360,12 @@ errori:
             Ssql = Ssql & vbCrLf & " Date = " & StringaData(rrcd0.Fields("Date").Value)
             Ssql = Ssql & vbCrLf & " and idsede = " & rrcd0.Fields("idsede").Value
             Ssql = Ssql & vbCrLf & " and idValuta = " & rrcd0.Fields("IdValuta").Value
-            ' A null idprogetto leaves the project out of the match, so a row with any project for
-            ' the same date, office and currency can be the one overwritten.
+            ' A null idprogetto is matched with "is null", so only a row without a project for the
+            ' same date, office and currency can be the one overwritten.
             If Not IsNt(rrcd0.Fields("idprogetto").Value) Then
                 Ssql = Ssql & vbCrLf & " and idprogetto = " & rrcd0.Fields("idprogetto").Value
+            Else
+                Ssql = Ssql & vbCrLf & " and idprogetto is null"
             End If
             rrcd1.Open(Ssql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
             ' A missing row is added; otherwise the first matching row is overwritten with the

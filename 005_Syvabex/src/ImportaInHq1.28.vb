@@ -77,7 +77,7 @@ Partial Module ImportaInHq1
         If I_Sede And Id_SedeGlobale <> Id_sede Then
             ' This repeats the site filter used by the bulk insert, so both paths cover the same
             ' rows.
-            Ssql = Ssql & vbCrLf & " where idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
+            Ssql = Ssql & vbCrLf & If(Id_SedeGlobale = 1, " and", " where") & " idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
         End If
 
         rrcd0.Open(Ssql, CnS, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)

@@ -252,7 +252,7 @@ Partial Module ImportaInHq1
 
         segno = F_Coordinamento(Id_SedeGlobale)
 
-        If segno And Not Id_SedeGlobale = Id_sede Then
+        If segno And Not Id_SedeGlobale = Id_sede And Not Id_SedeGlobale = 1 Then
             Ssql = Ssql & vbCrLf & " where idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
         End If
 

@@ -81,7 +81,7 @@ Partial Module ImportaInHq1
             ' Same site filter as the insert, so the mirror reads the same subset of rows that was
             ' eligible for copying.
             If F_Coordinamento(Id_SedeGlobale) And Not Id_SedeGlobale = VariabiliComuni.Id_sede Then
-                Ssql = Ssql & vbCrLf & " where idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
+                Ssql = Ssql & vbCrLf & If(Id_SedeGlobale = 1, " and", " where") & " idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
             Else
             End If
 
@@ -391,7 +391,7 @@ errori:
 
 
             If F_Coordinamento(Id_SedeGlobale) And Not Id_SedeGlobale = VariabiliComuni.Id_sede Then
-                Ssql = Ssql & vbCrLf & " where idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
+                Ssql = Ssql & vbCrLf & If(Id_SedeGlobale = 1, " and", " where") & " idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
             Else
             End If
 

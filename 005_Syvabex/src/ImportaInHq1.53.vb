@@ -33,7 +33,7 @@ Partial Module ImportaInHq1
         ' A coordination site that is itself the global site reads every row. Any other
         ' coordination site skips its own rows and the headquarters rows.
         If F_Coordinamento(Id_SedeGlobale) And Id_sede = Id_SedeGlobale Then
-        ElseIf F_Coordinamento(Id_SedeGlobale) And Not (Id_sede = Id_SedeGlobale) Then
+        ElseIf F_Coordinamento(Id_SedeGlobale) And Not (Id_sede = Id_SedeGlobale) And Id_SedeGlobale <> 1 Then
             Ssql = Ssql & vbCrLf & " where "
             Ssql = Ssql & vbCrLf & " idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
         End If

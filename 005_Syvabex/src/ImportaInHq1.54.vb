@@ -79,7 +79,7 @@ Partial Module ImportaInHq1
 
 
             If F_Coordinamento(Identificasede.Id_SedeGlobale) And Not Identificasede.Id_SedeGlobale = Id_sede Then
-                Ssql = Ssql & vbCrLf & " where idsedelocale > 1 and not idsedelocale = " & Identificasede.Id_SedeGlobale
+                Ssql = Ssql & vbCrLf & If(Identificasede.Id_SedeGlobale = 1, " and", " where") & " idsedelocale > 1 and not idsedelocale = " & Identificasede.Id_SedeGlobale
             End If
 
             rrcd0.Open(Ssql, CnS, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)

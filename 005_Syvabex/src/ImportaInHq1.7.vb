@@ -87,7 +87,7 @@ Partial Module ImportaInHq1
 
         End If
         If F_Coordinamento(Id_SedeGlobale) And Id_SedeGlobale <> Id_sede Then
-            Ssql = Ssql & vbCrLf & " where idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
+            Ssql = Ssql & vbCrLf & If(Id_SedeGlobale = 1, " and", " where") & " idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
         End If
         rrcd0.Open(Ssql, CnS, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         ' With no rows, the progress bar stays hidden and the loop below is skipped.
@@ -246,7 +246,7 @@ Err_io:
 
         End If
         If F_Coordinamento(Id_SedeGlobale) And Id_SedeGlobale <> Id_sede Then
-            Ssql = Ssql & vbCrLf & " where idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
+            Ssql = Ssql & vbCrLf & If(Id_SedeGlobale = 1, " and", " where") & " idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
         End If
         rrcd0.Open(Ssql, CnS, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         If Not rrcd0.EOF Then

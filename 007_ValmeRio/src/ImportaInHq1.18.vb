@@ -162,7 +162,7 @@ ErrGestione:
 
         End If
         If Is_Coordinamento And Id_SedeGlobale <> Id_Sede Then
-            sSql = sSql & vbCrLf & " where idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
+            sSql = sSql & vbCrLf & If(Id_SedeGlobale = 1, " and ", " where ") & "idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
         End If
         rrcd0.Open(sSql, CnS, adOpenKeyset, adLockPessimistic)
 
@@ -185,10 +185,12 @@ ErrGestione:
             sSql = sSql & vbCrLf & " Date = " & StringaData(rrcd0.Fields("Date").Value)
             sSql = sSql & vbCrLf & " and idsede = " & rrcd0.Fields("idsede").Value
             sSql = sSql & vbCrLf & " and idvaluta = " & rrcd0.Fields("IdValuta").Value
-            ' When IsNt is True for idprogetto, the project is left out of the lookup, because "=
-            ' NULL" would never match. The row is then found by date, office and currency alone.
+            ' When IsNt is True for idprogetto, the project is matched with "is null", because "=
+            ' NULL" would never match. The row is then found among rows without a project.
             If IsNt(rrcd0.Fields("idprogetto")) = False Then
                 sSql = sSql & vbCrLf & " and idprogetto = " & rrcd0.Fields("idprogetto").Value
+            Else
+                sSql = sSql & vbCrLf & " and idprogetto is null"
             End If
 
             ' Reads and writes the head office database through cn, while rrcd0 reads the synchro
