@@ -5,8 +5,8 @@ Partial Module ImportaInHq1
     ''' of the same name, so only the value passed in selects the rows.
     ''' </summary>
     Public Sub Import_CespitiAmmortamenti(ByRef DbOut As String, ByRef DbSource As String, ByRef C_Sede As Double)
-        ' Any error shows its message and resumes at the next statement. The run therefore always
-        ' reaches AggiornaSynchro, even after a failed step.
+        ' Any error shows its message. Outside the row-by-row path the run resumes at the next
+        ' statement; inside it the open objects are closed and the step is not logged.
         On Error GoTo errori
         Dim incremento As Double
         Dim Progress As Double
@@ -133,6 +133,15 @@ Partial Module ImportaInHq1
         Exit Sub
 errori:
         MsgBox(Err.Description)
+        If errorImp = True Then
+            If rrcd1.State <> ObjectStateEnum.adStateClosed Then
+                If rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+                rrcd1.Close()
+            End If
+            If rrcd0.State <> ObjectStateEnum.adStateClosed Then rrcd0.Close()
+            If CnS.State <> ObjectStateEnum.adStateClosed Then CnS.Close()
+            Exit Sub
+        End If
         Resume Next
     End Sub
     ''' <summary>
@@ -182,7 +191,7 @@ errori:
                 rrcd0.MoveFirst()
                 ImportaParziale.ProgressBar1.Value = Progress
             End If
-            Do While rrcd0.EOF = False
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd0.EOF = False
                 sSql = "select * from "
                 sSql = sSql & vbCrLf & " CespitiConservazione"
                 sSql = sSql & vbCrLf & " where "
