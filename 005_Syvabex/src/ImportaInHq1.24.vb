@@ -131,7 +131,7 @@ Partial Module ImportaInHq1
             Ssql = Ssql & vbCrLf & " OR Exists ( select IdContatto  "
             Ssql = Ssql & vbCrLf & " from [" & DbSource & "].[dbo].[PartitaDoppia]"
             Ssql = Ssql & vbCrLf & " where "
-            Ssql = Ssql & vbCrLf & " IdContatto = [" & DbSource & "].[dbo].[PartitaDoppia].IdContatto"
+            Ssql = Ssql & vbCrLf & " [" & DbSource & "].[dbo].[PartitaDoppia].IdContatto = [" & DbSource & "].[dbo].[contatti].IdContatto"
             Ssql = Ssql & vbCrLf & "))"
             ' The trailing " and " joins this block to the NOT EXISTS clause that always follows.
             ' Each optional block must end with it.
@@ -143,7 +143,7 @@ Partial Module ImportaInHq1
             Ssql = Ssql & vbCrLf & " OR Exists ( select IdContatto  "
             Ssql = Ssql & vbCrLf & " from [" & DbSource & "].[dbo].[PartitaDoppia]"
             Ssql = Ssql & vbCrLf & " where "
-            Ssql = Ssql & vbCrLf & " IdContatto = [" & DbSource & "].[dbo].[PartitaDoppia].IdContatto"
+            Ssql = Ssql & vbCrLf & " [" & DbSource & "].[dbo].[PartitaDoppia].IdContatto = [" & DbSource & "].[dbo].[contatti].IdContatto"
             Ssql = Ssql & vbCrLf & "))"
             Ssql = Ssql & vbCrLf & " and "
         End If

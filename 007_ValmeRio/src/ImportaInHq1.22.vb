@@ -129,7 +129,7 @@ Partial Module ImportaInHq1
             sSql = sSql & vbCrLf & " OR Exists ( select IdContatto  "
             sSql = sSql & vbCrLf & " from [" & DbSource & "].[dbo].[PartitaDoppia]"
             sSql = sSql & vbCrLf & " where "
-            sSql = sSql & vbCrLf & " IdContatto = [" & DbSource & "].[dbo].[PartitaDoppia].IdContatto"
+            sSql = sSql & vbCrLf & " [" & DbSource & "].[dbo].[PartitaDoppia].IdContatto = [" & DbSource & "].[dbo].[contatti].IdContatto"
             sSql = sSql & vbCrLf & "))"
             sSql = sSql & vbCrLf & " and "
         End If
@@ -144,7 +144,7 @@ Partial Module ImportaInHq1
             sSql = sSql & vbCrLf & " OR Exists ( select IdContatto  "
             sSql = sSql & vbCrLf & " from [" & DbSource & "].[dbo].[PartitaDoppia]"
             sSql = sSql & vbCrLf & " where "
-            sSql = sSql & vbCrLf & " IdContatto = [" & DbSource & "].[dbo].[PartitaDoppia].IdContatto"
+            sSql = sSql & vbCrLf & " [" & DbSource & "].[dbo].[PartitaDoppia].IdContatto = [" & DbSource & "].[dbo].[contatti].IdContatto"
             sSql = sSql & vbCrLf & "))"
             sSql = sSql & vbCrLf & " and "
         End If
@@ -176,7 +176,7 @@ Partial Module ImportaInHq1
 
             If Is_Coordinamento And Not (Identificasede.Id_SedeGlobale = Id_sede) Then
                 ' se sono in sequel e ho selezionato una sede satellite
-                sSql = sSql & vbCrLf & " where idsedelocale > 1 and not idsedelocale = " & Identificasede.Id_SedeGlobale
+                sSql = sSql & vbCrLf & If(Id_SedeGlobale = 1, " and", " where") & " idsedelocale > 1 and not idsedelocale = " & Identificasede.Id_SedeGlobale
             End If
             ' A keyset cursor is used so that RecordCount has a value after MoveLast.
             rrcd0.Open(sSql, CnS, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
@@ -192,7 +192,7 @@ Partial Module ImportaInHq1
                 rrcd0.MoveFirst()
                 ImportaParziale.ProgressBar1.Value = CInt(pos)
             End If
-            Do While Not rrcd0.EOF
+            Do While rrcd0.State = ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
                 sSql = "select * from "
                 sSql = sSql & vbCrLf & " contatti"
                 sSql = sSql & vbCrLf & " where "
