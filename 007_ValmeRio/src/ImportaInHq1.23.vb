@@ -7,7 +7,7 @@ Partial Module ImportaInHq1
     ''' </summary>
     Public Sub ImportaTabellaContattiPLoco(ByRef NomeTabella As String)
         'prendo da Loco
-        On Error Resume Next
+        On Error GoTo ErrHandler
         Dim PassoProgressBar As Decimal
         Call AggiornaSynchro(Id_sede, "Importa Contatti  prevale loco", "")
         sql = "select * from Contatti"
@@ -209,5 +209,14 @@ Partial Module ImportaInHq1
             rrcd0.MoveNext()
         Loop
         rrcd0.Close()
+        Exit Sub
+ErrHandler:
+        Dim ErroreImport As Exception = Err.GetException()
+        If rrcd1.State <> ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        If rrcd0.State <> ObjectStateEnum.adStateClosed Then rrcd0.Close()
+        Throw ErroreImport
     End Sub
 End Module
