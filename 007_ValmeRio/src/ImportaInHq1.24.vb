@@ -82,7 +82,7 @@ Partial Module ImportaInHq1
             End If
 
             If Is_Coordinamento And Id_sedeglobale <> Id_sede Then
-                sSql = sSql & vbCrLf & " where idsedelocale > 1 and not idsedelocale = " & Id_sedeglobale
+                sSql = sSql & vbCrLf & If(Id_sedeglobale = 1, " and", " where") & " idsedelocale > 1 and not idsedelocale = " & Id_sedeglobale
             End If
 
 
