@@ -146,7 +146,7 @@ Partial Module ImportaInHq1
             ImportaParziale.ProgressBar1.Value = avanza
         End If
 
-        Do While Not rrcd0.EOF
+        Do While rrcd0.State = ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
 
             sSql = "select * from "
             sSql = sSql & vbCrLf & " conti"
@@ -226,20 +226,20 @@ Partial Module ImportaInHq1
         sSql = "UPDATE [" & DbOut & "].[dbo].[Conti] SET"
         ' IdGruppi is copied only where the matching source row has a non-NULL value. Target rows
         ' with no source match get a NULL subquery and are left alone.
-        sSql = sSql & vbCrLf & " IdGruppi=(Select IdGruppi "
+        sSql = sSql & vbCrLf & " IdGruppi=(Select MAX(IdGruppi) "
         sSql = sSql & vbCrLf & " from [" & DbSource & "].[dbo].[Conti]"
         sSql = sSql & vbCrLf & " where IdConto =  [" & DbOut & "].[dbo].[Conti].[IdConto])"
-        sSql = sSql & vbCrLf & " WHERE NOT  (Select IdGruppi   "
+        sSql = sSql & vbCrLf & " WHERE NOT  (Select MAX(IdGruppi)   "
         sSql = sSql & vbCrLf & " from [" & DbSource & "].[dbo].[Conti]"
         sSql = sSql & vbCrLf & " where IdConto =  [" & DbOut & "].[dbo].[Conti].[IdConto]) IS NULL"
         CreaEseguiSpImport(sSql)
 
         ' Same rule as IdGruppi, applied to IdMastro.
         sSql = "UPDATE [" & DbOut & "].[dbo].[Conti] SET"
-        sSql = sSql & vbCrLf & " IdMastro=(Select IdMastro "
+        sSql = sSql & vbCrLf & " IdMastro=(Select MAX(IdMastro) "
         sSql = sSql & vbCrLf & " from [" & DbSource & "].[dbo].[Conti]"
         sSql = sSql & vbCrLf & " where IdConto =  [" & DbOut & "].[dbo].[Conti].[IdConto])"
-        sSql = sSql & vbCrLf & " WHERE NOT  (Select IdMastro   "
+        sSql = sSql & vbCrLf & " WHERE NOT  (Select MAX(IdMastro)   "
         sSql = sSql & vbCrLf & " from [" & DbSource & "].[dbo].[Conti]"
         sSql = sSql & vbCrLf & " where IdConto =  [" & DbOut & "].[dbo].[Conti].[IdConto]) IS NULL"
         CreaEseguiSpImport(sSql)
@@ -346,7 +346,7 @@ L0:
 
             ImportaParziale.ProgressBar1.Value = avanza
         End If
-        Do While Not rrcd0.EOF
+        Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
             sSql = "select * from "
             sSql = sSql & vbCrLf & " ContiTitoli"
             sSql = sSql & vbCrLf & " where "
