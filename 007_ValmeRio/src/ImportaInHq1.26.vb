@@ -203,8 +203,7 @@ errd:
         If Id_SedeGlobale = 1 Then
             sSql = sSql & vbCrLf & " where "
             sSql = sSql & vbCrLf & " idsedelocale > 1"
-        End If
-        If Is_Coordinamento And Not (Id_SedeGlobale = Id_sede) Then
+        ElseIf Is_Coordinamento And Not (Id_SedeGlobale = Id_sede) Then
             sSql = sSql & vbCrLf & " where idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
         End If
 
