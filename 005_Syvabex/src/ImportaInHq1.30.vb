@@ -210,7 +210,7 @@ Gest_Err:
             rrcd0.MoveFirst()
             ImportaParziale.ProgressBar1.Value = FaseNum
         End If
-        Do While Not rrcd0.EOF
+        Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
             Ssql = "select * from "
             Ssql = Ssql & vbCrLf & " Elencocoordinamenti"
             Ssql = Ssql & vbCrLf & " where "
@@ -237,6 +237,7 @@ Gest_Err:
             rrcd1.Fields("iddipendenza").Value = rrcd0.Fields("iddipendenza").Value
             rrcd1.Fields("Dipendenza").Value = rrcd0.Fields("Dipendenza").Value
             rrcd1.Update()
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
             rrcd1.Close()
             ' ProgressBar.Value throws when set above Maximum, and rounding of Passo can push the
             ' last step past it, so the running total restarts at zero instead.
@@ -321,7 +322,7 @@ Gest_Err:
             rrcd0.MoveFirst()
             ImportaParziale.ProgressBar1.Value = FaseNum
         End If
-        Do While Not rrcd0.EOF
+        Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
             Ssql = "select * from "
             Ssql = Ssql & vbCrLf & " finanziatore"
             Ssql = Ssql & vbCrLf & " where "
@@ -339,6 +340,7 @@ Gest_Err:
             rrcd1.Fields("ComodoAutoNumberSede").Value = rrcd0.Fields("ComodoAutoNumberSede").Value
             rrcd1.Fields("idsedelocale").Value = rrcd0.Fields("idsedelocale").Value
             rrcd1.Update()
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
             rrcd1.Close()
             If FaseNum + Passo > ImportaParziale.ProgressBar1.Maximum Then
                 FaseNum = 0

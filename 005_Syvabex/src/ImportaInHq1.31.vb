@@ -88,7 +88,7 @@ Module ImportaInHq1
                 ImportaParziale.ProgressBar1.Value = ContaProgress
             End If
 
-            Do While rrcd0.EOF = False
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd0.EOF = False
                 Ssql = "select * from "
                 Ssql = Ssql & vbCrLf & " funzione"
                 Ssql = Ssql & vbCrLf & " where "
@@ -108,6 +108,7 @@ Module ImportaInHq1
                 rrcd1!idsedelocale = rrcd0!idsedelocale
 
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
                 ' Wrapping to 0 keeps the accumulated Double from pushing Value past Maximum,
                 ' which ProgressBar rejects with an exception.
@@ -239,7 +240,7 @@ errore:
                 ImportaParziale.ProgressBar1.Value = ContaProgress
             End If
 
-            Do While rrcd0.EOF = False
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd0.EOF = False
                 Ssql = "select * from "
                 Ssql = Ssql & vbCrLf & " gruppicoge"
                 Ssql = Ssql & vbCrLf & " where "
@@ -285,6 +286,7 @@ errore:
                 rrcd1!IDAreaOng = rrcd0!IDAreaOng
 
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
                 If ContaProgress + ContaRecord > ImportaParziale.ProgressBar1.Maximum Then
                     ContaProgress = 0
@@ -395,7 +397,7 @@ errore:
                 ImportaParziale.ProgressBar1.Value = ContaProgress
             End If
 
-            Do While rrcd0.EOF = False
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd0.EOF = False
                 Ssql = "select * from "
                 Ssql = Ssql & vbCrLf & " indirizzomail"
                 Ssql = Ssql & vbCrLf & " where "
@@ -421,6 +423,7 @@ errore:
                 rrcd1!idprogetto = rrcd0!idprogetto
 
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
                 If ContaProgress + ContaRecord > ImportaParziale.ProgressBar1.Maximum Then
                     ContaProgress = 0

@@ -79,7 +79,7 @@ Partial Module ImportaInHq1
                 rrcd0.MoveFirst()
                 ImportaParziale.ProgressBar1.Value = v2
             End If
-            Do While Not rrcd0.EOF
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
                 Ssql = "select * from "
                 Ssql = Ssql & vbCrLf & " info_amministrative"
                 Ssql = Ssql & vbCrLf & " where "
@@ -99,6 +99,7 @@ Partial Module ImportaInHq1
                 rrcd1.Fields("ComodoAutoNumberSede").Value = rrcd0.Fields("ComodoAutoNumberSede").Value
                 rrcd1.Fields("idsedelocale").Value = rrcd0.Fields("idsedelocale").Value
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
                 ' Wrapping to 0 keeps Value within Maximum, because a ProgressBar rejects a Value
                 ' above Maximum.
@@ -155,7 +156,7 @@ Resume Next
                 rrcd0.MoveFirst()
                 ImportaParziale.ProgressBar1.Value = v2
             End If
-            Do While Not rrcd0.EOF
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
                 Ssql = "select * from "
                 Ssql = Ssql & vbCrLf & " NaturaServizi"
                 Ssql = Ssql & vbCrLf & " where "
@@ -170,6 +171,7 @@ Resume Next
                 End If
                 rrcd1.Fields("descrizione").Value = rrcd0.Fields("descrizione").Value
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
                 If v2 + v1 > ImportaParziale.ProgressBar1.Maximum Then v2 = 0
                 v2 = v2 + v1
@@ -230,7 +232,7 @@ Resume Next
                 rrcd0.MoveFirst()
                 ImportaParziale.ProgressBar1.Value = v2
             End If
-            Do While Not rrcd0.EOF
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
                 Ssql = "select * from "
                 Ssql = Ssql & vbCrLf & " NotaDescrizone"
                 Ssql = Ssql & vbCrLf & " where "
@@ -242,6 +244,7 @@ Resume Next
                 rrcd1.Fields("IDNota").Value = rrcd0.Fields("IDNota").Value
                 rrcd1.Fields("descrizione").Value = rrcd0.Fields("descrizione").Value
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
                 If v2 + v1 > ImportaParziale.ProgressBar1.Maximum Then v2 = 0
                 v2 = v2 + v1
@@ -321,7 +324,7 @@ Resume Next
                 rrcd0.MoveFirst()
                 ImportaParziale.ProgressBar1.Value = v2
             End If
-            Do While Not rrcd0.EOF
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
                 Ssql = "select * from "
                 Ssql = Ssql & vbCrLf & " NotaDettaglio"
                 Ssql = Ssql & vbCrLf & " where "
@@ -342,6 +345,7 @@ Resume Next
                 rrcd1.Fields("TassoCambio").Value = rrcd0.Fields("TassoCambio").Value
                 rrcd1.Fields("IdNotaDettaglio").Value = rrcd0.Fields("IdNotaDettaglio").Value
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
                 If v2 + v1 > ImportaParziale.ProgressBar1.Maximum Then v2 = 0
                 v2 = v2 + v1

@@ -137,7 +137,7 @@ Partial Module ImportaInHq1
                 rrcd0.MoveFirst()
                 ImportaParziale.ProgressBar1.Value = I
             End If
-            Do While Not rrcd0.EOF
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
                 Ssql = "select * from "
                 Ssql = Ssql & vbCrLf & " NotaIntestazione"
                 Ssql = Ssql & vbCrLf & " where "
@@ -188,6 +188,7 @@ Partial Module ImportaInHq1
                 rrcd1.Fields("IdAttivita").Value = rrcd0.Fields("IdAttivita").Value
                 rrcd1.Fields("IdOrdine").Value = rrcd0.Fields("IdOrdine").Value
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 ' rrcd1 is reopened for every source row, so it must be closed before the next
                 ' Open.
                 rrcd1.Close()
@@ -323,7 +324,7 @@ ERR_NotaIntestazione:
             rrcd0.MoveFirst()
             ImportaParziale.ProgressBar1.Value = I
         End If
-        Do While Not rrcd0.EOF
+        Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
             Ssql = "select * from "
             Ssql = Ssql & vbCrLf & " NoteDiDebito"
             Ssql = Ssql & vbCrLf & " where "
@@ -353,6 +354,7 @@ ERR_NotaIntestazione:
             rrcd1.Fields("IdGruppo").Value = rrcd0.Fields("IdGruppo").Value
             rrcd1.Fields("IdProgettoAdmin").Value = rrcd0.Fields("IdProgettoAdmin").Value
             rrcd1.Update()
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
             rrcd1.Close()
 
             ' Same wrap-around as for headers, which keeps Value within Maximum.

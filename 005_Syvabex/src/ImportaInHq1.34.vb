@@ -56,7 +56,7 @@ Partial Module ImportaInHq1
             ' The first row is already stored at index 0, so it is skipped before the loop appends
             ' the rest.
             If Not .EOF Then .MoveNext()
-            Do While Not .EOF
+            Do While .State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not .EOF
                 NumInd = NumInd + 1
                 ReDim Preserve arrInd(NumInd)
                 arrInd(NumInd) = .Fields("idsede").Value

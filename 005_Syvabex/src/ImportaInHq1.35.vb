@@ -382,7 +382,7 @@ Emd_Rtn:
                 rrcd0.MoveFirst()
                 ImportaParziale.ProgressBar1.Value = Km
             End If
-            Do While Not rrcd0.EOF
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
                 Ssql = "select * from "
                 Ssql = Ssql & vbCrLf & " partitadoppiaCollegate"
                 Ssql = Ssql & vbCrLf & " where "
@@ -401,6 +401,7 @@ Emd_Rtn:
                 rrcd1.Fields("idsede").Value = rrcd0.Fields("idsede").Value
                 rrcd1.Fields("Form").Value = rrcd0.Fields("Form").Value
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
                 ' The bar wraps to 0 before going past Maximum, because a ProgressBar value above
                 ' Maximum raises an exception.

@@ -185,7 +185,7 @@ Partial Module ImportaInHq1
                 rrcd0.MoveFirst()
                 My.Forms.ImportaParziale.ProgressBar1.Value = Cf
             End If
-            Do While Not rrcd0.EOF
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
                 Ssql = "select * from "
                 Ssql = Ssql & vbCrLf & " partitadoppiaExtra"
                 Ssql = Ssql & vbCrLf & " where "
@@ -290,6 +290,7 @@ Partial Module ImportaInHq1
                         rrcd1("IdEconP").Value = rrcd0("IdEconP").Value
                     End If
                     rrcd1.Update()
+                    If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
 
                 End If
                 rrcd1.Close()

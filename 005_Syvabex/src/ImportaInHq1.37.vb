@@ -70,7 +70,7 @@ Partial Module ImportaInHq1
                 ImportaParziale.ProgressBar1.Value = PercImp
             End If
             ' With no rows the loop is skipped and the progress bar is left as it was.
-            Do While rrcd0.EOF = False
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd0.EOF = False
 
                 Ssql = "select * from "
                 Ssql = Ssql & vbCrLf & " PartitaDoppiaRipartizioni"
@@ -94,6 +94,7 @@ Partial Module ImportaInHq1
                 rrcd1!IdSedeOrigine = rrcd0!IdSedeOrigine
 
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
                 ' The bar's Value may not go above Maximum, so the running total starts again at
                 ' zero before it would pass it. Rounding makes this matter: 3 rows on a Maximum of
@@ -205,7 +206,7 @@ errori:
                 rrcd0.MoveFirst()
                 ImportaParziale.ProgressBar1.Value = PercImp
             End If
-            Do While rrcd0.EOF = False
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd0.EOF = False
 
                 Ssql = "select * from "
                 Ssql = Ssql & vbCrLf & " PercipientiDettaglio"
@@ -239,6 +240,7 @@ errori:
                 rrcd1!IdProgettoAdmin = rrcd0!IdProgettoAdmin
 
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
                 If (PercImp + IncPerc) > ImportaParziale.ProgressBar1.Maximum Then
                     PercImp = 0
@@ -328,7 +330,7 @@ errori:
                 rrcd0.MoveFirst()
                 ImportaParziale.ProgressBar1.Value = PercImp
             End If
-            Do While rrcd0.EOF = False
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd0.EOF = False
 
                 Ssql = "select * from "
                 Ssql = Ssql & vbCrLf & " PercipientiIrpef"
@@ -350,6 +352,7 @@ errori:
                 rrcd1!idsedelocale = rrcd0!idsedelocale
 
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
                 If (PercImp + IncPerc) > ImportaParziale.ProgressBar1.Maximum Then
                     PercImp = 0

@@ -59,7 +59,7 @@ Partial Module ImportaInHq1
             rrcd0.MoveNext()
         End If
 
-        While Not rrcd0.EOF
+        While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
             NumInd = NumInd + 1
             ReDim Preserve arrInd(NumInd)
             arrInd(NumInd) = rrcd0!idsedelocale.Value
@@ -216,7 +216,7 @@ Partial Module ImportaInHq1
                     rrcd0.MoveFirst()
                     ImportaParziale.ProgressBar1.Value = IncP
                 End If
-                Do While Not rrcd0.EOF
+                Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
                     Ssql = "select * from "
                     Ssql = Ssql & vbCrLf & " PercipientiTesta"
                     Ssql = Ssql & vbCrLf & " where "
@@ -276,6 +276,7 @@ Partial Module ImportaInHq1
                     rrcd1!OneriOng4.Value = rrcd0!OneriOng4.Value
 
                     rrcd1.Update()
+                    If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                     rrcd1.Close()
                     ' The bar wraps to 0 before passing Maximum, because the progress bar raises
                     ' an error for a Value above Maximum and the summed Double step can overshoot

@@ -95,7 +95,7 @@ Partial Module ImportaInHq1
                 rrcd0.MoveFirst()
                 ImportaParziale.ProgressBar1.Value = CInt(Avanzamento)
             End If
-            Do While Not rrcd0.EOF
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
                 Ssql = "select * from "
                 Ssql = Ssql & vbNewLine & " PercipientiTestaPagamento"
                 Ssql = Ssql & vbNewLine & " where "
@@ -122,6 +122,7 @@ Partial Module ImportaInHq1
                 rrcd1!IdSedeAmm = rrcd0!IdSedeAmm
 
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
 
                 If Avanzamento + Addizione > ImportaParziale.ProgressBar1.Maximum Then

@@ -159,7 +159,7 @@ Partial Module ImportaInHq1
             End If
             ' When the source has no rows, the loop body never runs, and the step size and
             ' progress bar are left untouched.
-            Do Until rrcd0.EOF
+            Do Until rrcd0.State <> ADODB.ObjectStateEnum.adStateOpen OrElse rrcd0.EOF
 
 
 
@@ -228,6 +228,7 @@ Partial Module ImportaInHq1
 
 
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
 
                 rrcd1.Close()
 

@@ -199,7 +199,7 @@ Partial Module ImportaInHq1
             End If
 
 
-            Do While rrcd0.EOF = False
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd0.EOF = False
                 Ssql = "select * from "
                 Ssql = Ssql & vbCrLf & " PrevisionaleAnno"
                 Ssql = Ssql & vbCrLf & " where "
@@ -250,6 +250,7 @@ Partial Module ImportaInHq1
                 ' The target recordset is closed on every pass because it is reopened with the
                 ' next row's key.
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
 
                 ' This wraps to zero instead of passing Maximum, so Value never goes out of the
@@ -424,7 +425,7 @@ errori:
             End If
 
 
-            Do While rrcd0.EOF = False
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd0.EOF = False
                 Ssql = "select * from "
                 Ssql = Ssql & vbCrLf & " PrevisionaleDebiti"
                 Ssql = Ssql & vbCrLf & " where "
@@ -472,6 +473,7 @@ errori:
 
 
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
 
 

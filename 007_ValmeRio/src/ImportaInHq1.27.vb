@@ -79,7 +79,7 @@ Partial Module ImportaInHq1
                 ImportaParziale.ProgressBar1.Value = CInt(step1)
 
             End If
-            Do While Not rrcd0.EOF
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
                 sSql = "select * from "
                 sSql = sSql & vbNewLine & " ControlloProceduraAcquisti"
                 sSql = sSql & vbNewLine & " where "
@@ -105,6 +105,7 @@ Partial Module ImportaInHq1
                 rrcd1.Fields("ComodoAutoNumberSede").Value = rrcd0.Fields("ComodoAutoNumberSede").Value
                 rrcd1.Fields("idsedelocale").Value = rrcd0.Fields("idsedelocale").Value
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
                 ' This wraps the bar back to zero so that Value never goes above Maximum.
                 If step1 + i > ImportaParziale.ProgressBar1.Maximum Then
@@ -195,7 +196,7 @@ errori:
                 ImportaParziale.ProgressBar1.Value = CInt(step1)
 
             End If
-            Do While Not rrcd0.EOF
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
                 sSql = "select * from "
                 sSql = sSql & vbNewLine & " countryrapresentative"
                 sSql = sSql & vbNewLine & " where "
@@ -214,6 +215,7 @@ errori:
                 rrcd1.Fields("ComodoAutoNumberSede").Value = rrcd0.Fields("ComodoAutoNumberSede").Value
                 rrcd1.Fields("idsedelocale").Value = rrcd0.Fields("idsedelocale").Value
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
                 If step1 + i > ImportaParziale.ProgressBar1.Maximum Then
                     step1 = 0
@@ -295,7 +297,7 @@ errori:
                 ImportaParziale.ProgressBar1.Value = CInt(step1)
 
             End If
-            Do While Not rrcd0.EOF
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
                 sSql = "select * from "
                 sSql = sSql & vbNewLine & " datereport"
                 sSql = sSql & vbNewLine & " where "
@@ -320,6 +322,7 @@ errori:
                 rrcd1.Fields("KindOfReport").Value = rrcd0.Fields("KindOfReport").Value
                 rrcd1.Fields("periodo").Value = rrcd0.Fields("periodo").Value
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
                 If step1 + i > ImportaParziale.ProgressBar1.Maximum Then
                     step1 = 0
@@ -378,7 +381,7 @@ errori:
                 ImportaParziale.ProgressBar1.Value = CInt(step1)
 
             End If
-            Do While Not rrcd0.EOF
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
                 sSql = "select * from "
                 sSql = sSql & vbNewLine & " descrizione_buste_paga"
                 sSql = sSql & vbNewLine & " where "
@@ -391,6 +394,7 @@ errori:
                 End If
                 rrcd1.Fields("Description").Value = rrcd0.Fields("Description").Value
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
                 If step1 + i > ImportaParziale.ProgressBar1.Maximum Then
                     step1 = 0

@@ -70,7 +70,7 @@ Partial Module ImportaInHq1
         sql = "DELETE FROM dizionario "
         sql = sql & vbCrLf & " Where "
         sql = sql & vbCrLf & " Not exists (Select BudgetItem  From GruppiCoge  D where BudgetItem=dizionario.BudgetItem) and Nometabella = 'GruppiCoge'"
-        sSql = sSql & vbCrLf & "OR Italiano IS NULL"
+        sql = sql & vbCrLf & "OR Italiano IS NULL"
 
         cn.Execute(sql)
 
@@ -351,7 +351,7 @@ Pro_Err:
         End If
 
         ' With an empty source, st1 and num stay 0 and the loop body never runs.
-        Do Until rrcd0.EOF
+        Do Until rrcd0.State <> ObjectStateEnum.adStateOpen OrElse rrcd0.EOF
 
 
             sSql = "select * from "
@@ -384,6 +384,7 @@ Pro_Err:
             rrcd1.Fields("iddipendenza").Value = rrcd0.Fields("iddipendenza").Value
             rrcd1.Fields("Dipendenza").Value = rrcd0.Fields("Dipendenza").Value
             rrcd1.Update()
+            If rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
             rrcd1.Close()
             ' Restarts the bar at 0 rather than let the accumulated fractional steps push Value
             ' past Maximum, which the ProgressBar rejects.

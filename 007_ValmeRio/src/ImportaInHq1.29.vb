@@ -110,7 +110,7 @@ Partial Module ImportaInHq1
             ImportaParziale.ProgressBar1.Value = sk
         End If
         ' On an empty source the loop is skipped and the progress bar keeps its earlier state.
-        Do While Not rrcd0.EOF
+        Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
             sSql = "select * from "
             sSql = sSql & vbCrLf & " finanziatore"
             sSql = sSql & vbCrLf & " where "
@@ -130,6 +130,7 @@ Partial Module ImportaInHq1
             rrcd1!ComodoAutoNumberSede = rrcd0!ComodoAutoNumberSede
             rrcd1!idsedelocale = rrcd0!idsedelocale
             rrcd1.Update()
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
             rrcd1.Close()
 
             ' The Double step can add up past Maximum. Restarting from 0 keeps Value within the

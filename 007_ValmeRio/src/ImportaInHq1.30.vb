@@ -110,7 +110,7 @@ Partial Module ImportaInHq1
 				rrcd0.MoveFirst()
 				ImportaParziale.ProgressBar1.Value = Prog
 			End If
-			Do While rrcd0.EOF = False
+			Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd0.EOF = False
 				sSql = "select * from "
 				sSql = sSql & vbCrLf & " gruppicoge"
 				sSql = sSql & vbCrLf & " where "
@@ -147,6 +147,7 @@ Partial Module ImportaInHq1
 				
 				
 				rrcd1.Update()
+				If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
 				rrcd1.Close()
 				' The bar wraps to 0 instead of going past Maximum, because a Value outside the
 				' bar's range would raise an error.

@@ -212,7 +212,7 @@ errorImport:
 
 
             End If
-            Do While Not rrcd0.EOF
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
 
                 sSql = "select * from "
                 sSql = sSql & vbCrLf & " info_amministrative"
@@ -231,6 +231,7 @@ errorImport:
                 rrcd1.Fields("ComodoAutoNumberSede").Value = rrcd0.Fields("ComodoAutoNumberSede").Value
                 rrcd1.Fields("idsedelocale").Value = rrcd0.Fields("idsedelocale").Value
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
                 If sint + i > ImportaParziale.ProgressBar1.Maximum Then
                     sint = 0
@@ -302,7 +303,7 @@ errorImport:
 
 
             End If
-            Do While Not rrcd0.EOF
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
 
                 sSql = "select * from "
                 sSql = sSql & vbCrLf & " NaturaServizi"
@@ -316,6 +317,7 @@ errorImport:
                 End If
                 rrcd1.Fields("descrizione").Value = rrcd0.Fields("descrizione").Value
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
                 If sint + i > ImportaParziale.ProgressBar1.Maximum Then
                     sint = 0
@@ -397,7 +399,7 @@ errorImport:
 
 
             End If
-            Do While Not rrcd0.EOF
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
 
                 sSql = "select * from "
                 sSql = sSql & vbCrLf & " NotaDescrizone"
@@ -410,6 +412,7 @@ errorImport:
                 rrcd1.Fields("IDNota").Value = rrcd0.Fields("IDNota").Value
                 rrcd1.Fields("descrizione").Value = rrcd0.Fields("descrizione").Value
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
                 If sint + i > ImportaParziale.ProgressBar1.Maximum Then
                     sint = 0

@@ -127,7 +127,7 @@ Partial Module ImportaInHq1
 
         End If
 
-        Do Until rrcd0.EOF
+        Do Until rrcd0.State <> ADODB.ObjectStateEnum.adStateOpen OrElse rrcd0.EOF
 
 
             sSql = "select * from "
@@ -169,6 +169,7 @@ Partial Module ImportaInHq1
             rrcd1.Fields("IdGruppo").Value = rrcd0.Fields("IdGruppo").Value
             rrcd1.Fields("IdProgettoAdmin").Value = rrcd0.Fields("IdProgettoAdmin").Value
             rrcd1.Update()
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
             rrcd1.Close()
 
 

@@ -368,7 +368,7 @@ ErrImport1:
             End If
 
 
-            While Not rr.EOF
+            While rr.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rr.EOF
                 sSql = "select * from "
                 sSql = sSql & vbCrLf & " partitadoppiaCollegate"
                 sSql = sSql & vbCrLf & " where "
@@ -392,6 +392,7 @@ ErrImport1:
                 rr1!Form = rr!Form
 
                 rr1.Update()
+                If rr1.EditMode <> ADODB.EditModeEnum.adEditNone Then rr1.CancelUpdate()
                 rr1.Close()
                 ' The value wraps back to 0 so it never goes past Maximum when fractional steps
                 ' add up beyond it.

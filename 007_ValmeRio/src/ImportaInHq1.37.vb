@@ -204,7 +204,7 @@ Partial Module ImportaInHq1
                 ImportaParziale.ProgressBar1.Value = CInt(ConteggioRecordCorrenteImport)
             End If
             ' With an empty source the loop never runs and the progress bar stays hidden.
-            Do While rrcd0.EOF = False
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd0.EOF = False
 
 
                 sSql = "select * from "
@@ -317,6 +317,7 @@ Partial Module ImportaInHq1
                     End If
 
                     rrcd1.Update()
+                    If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 End If
 
                 rrcd1.Close()

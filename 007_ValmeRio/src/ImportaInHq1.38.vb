@@ -52,7 +52,7 @@ Partial Module ImportaInHq1
                 rrcd0.MoveFirst()
                 ImportaParziale.ProgressBar1.Value = ValoreProgress
             End If
-            Do While Not rrcd0.EOF
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
                 sSql = "select * from "
                 sSql = sSql & vbCrLf & " PartitaDoppiaRipartizioni"
                 sSql = sSql & vbCrLf & " where "
@@ -69,6 +69,7 @@ Partial Module ImportaInHq1
                 rrcd1.Fields("NumeroTransazioneOrigine").Value = rrcd0.Fields("NumeroTransazioneOrigine").Value
                 rrcd1.Fields("IdSedeOrigine").Value = rrcd0.Fields("IdSedeOrigine").Value
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
                 If ValoreProgress + Avanzamento > ImportaParziale.ProgressBar1.Maximum Then
                     ValoreProgress = 0
@@ -175,7 +176,7 @@ errHandler:
                 rrcd0.MoveFirst()
                 ImportaParziale.ProgressBar1.Value = ValoreProgress
             End If
-            Do While Not rrcd0.EOF
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
                 sSql = "select * from "
                 sSql = sSql & vbCrLf & " PercipientiDettaglio"
                 sSql = sSql & vbCrLf & " where "
@@ -203,6 +204,7 @@ errHandler:
                 rrcd1.Fields("idconto1").Value = rrcd0.Fields("idconto1").Value
                 rrcd1.Fields("IdProgettoAdmin").Value = rrcd0.Fields("IdProgettoAdmin").Value
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
                 If ValoreProgress + Avanzamento > ImportaParziale.ProgressBar1.Maximum Then
                     ValoreProgress = 0
@@ -290,7 +292,7 @@ errHandler:
                 rrcd0.MoveFirst()
                 ImportaParziale.ProgressBar1.Value = ValoreProgress
             End If
-            Do While Not rrcd0.EOF
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
 
                 sSql = "select * from "
                 sSql = sSql & vbCrLf & " PercipientiIrpef"
@@ -309,6 +311,7 @@ errHandler:
                 rrcd1.Fields("ComodoAutoNumberSede").Value = rrcd0.Fields("ComodoAutoNumberSede").Value
                 rrcd1.Fields("idsedelocale").Value = rrcd0.Fields("idsedelocale").Value
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
                 If ValoreProgress + Avanzamento > ImportaParziale.ProgressBar1.Maximum Then
                     ValoreProgress = 0

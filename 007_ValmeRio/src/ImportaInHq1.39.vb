@@ -62,7 +62,7 @@ Partial Module ImportaInHq1
             rrcd0.MoveNext()
         End If
 
-        Do While Not rrcd0.EOF
+        Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
             ' NumInd ends as the last index in use, not the count: three offices give arrInd(0) to
             ' arrInd(2) and NumInd = 2.
             NumInd = NumInd + 1
@@ -229,7 +229,7 @@ Partial Module ImportaInHq1
                     rrcd0.MoveFirst()
                     ImportaParziale.ProgressBar1.Value = Perc
                 End If
-                Do While rrcd0.EOF = False
+                Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd0.EOF = False
                     sSql = "select * from "
                     sSql = sSql & vbCrLf & " PercipientiTesta"
                     sSql = sSql & vbCrLf & " where "
@@ -287,6 +287,7 @@ Partial Module ImportaInHq1
                     rrcd1("OneriOng4").Value = rrcd0("OneriOng4").Value
 
                     rrcd1.Update()
+                    If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                     rrcd1.Close()
                     ' The bar restarts at 0 instead of passing Maximum, because a ProgressBar
                     ' throws when Value is set above Maximum.

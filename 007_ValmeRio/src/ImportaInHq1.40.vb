@@ -152,6 +152,7 @@ Partial Module ImportaInHq1
 
 
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
 
                 ' Progress wraps to 0 instead of going past Maximum, which the ProgressBar would

@@ -160,7 +160,7 @@ Partial Module ImportaInHq1
                 ImportaParziale.ProgressBar1.Value = i
             End If
             ' When the query returns no rows, the loop body never runs.
-            Do While Not rrcd0.EOF
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
                 sSql = "select * from "
                 sSql = sSql & vbCrLf & " Personale"
                 sSql = sSql & vbCrLf & " where "
@@ -222,6 +222,7 @@ Partial Module ImportaInHq1
                 rrcd1.Fields("Mese12").Value = rrcd0.Fields("Mese12").Value
                 rrcd1.Fields("Successivo").Value = rrcd0.Fields("Successivo").Value
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 ' This closes the recordset so the same object can be reopened on the next pass.
                 ' Opening an ADODB recordset that is already open raises an error.
                 rrcd1.Close()

@@ -418,6 +418,7 @@ WhoErr:
                 rrcd1!idRisorsa = rrcd0!idRisorsa
                 rrcd1!IdSedeCompetenza = rrcd0!IdSedeCompetenza
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
                 ' This wrap keeps Value from exceeding Maximum, which would throw.
                 If i + nRec > ImportaParziale.ProgressBar1.Maximum Then i = 0

@@ -58,7 +58,7 @@ Partial Module ImportaInHq1
             ImportaParziale.ProgressBar1.Value = CInt(stepp)
         End If
 
-        While Not rrcd0.EOF
+        While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
 
             sSql = "select * from "
             sSql = sSql & vbCrLf & " ProgetiTipoSpesa"
@@ -77,6 +77,7 @@ Partial Module ImportaInHq1
             rrcd1.Fields("id").Value = rrcd0.Fields("id").Value
             rrcd1.Fields("descrizione").Value = rrcd0.Fields("descrizione").Value
             rrcd1.Update()
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
 
             rrcd1.Close()
 
