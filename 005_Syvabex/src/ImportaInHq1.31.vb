@@ -126,11 +126,16 @@ Module ImportaInHq1
         Call AggiornaSynchro(IdSource, "Import in " & DbOut & " Funzioni Staff", "")
         Exit Sub
 
-' Any error shows its message and execution resumes at the next statement. The remaining steps,
-' including AggiornaSynchro, still run.
+' Any error shows its message, closes what is open and ends the import, so AggiornaSynchro does
+' not run.
 errore:
         MsgBox(Err.Description)
-        Resume Next
+        If rrcd1.State = ADODB.ObjectStateEnum.adStateOpen Then
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        If rrcd0.State = ADODB.ObjectStateEnum.adStateOpen Then rrcd0.Close()
+        If CnS.State = ADODB.ObjectStateEnum.adStateOpen Then CnS.Close()
 
     End Sub
     ''' <summary>

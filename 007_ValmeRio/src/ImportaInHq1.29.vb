@@ -15,14 +15,14 @@ Partial Module ImportaInHq1
         sql = "Delete FROM  Finanziatore WHERE  " &
        "(SELECT   COUNT(idFinanziatore) AS Conta"
         sql = sql & vbCrLf & " FROM finanziatore AS F" &
-        vbCrLf & " WHERE (idFinanziatore = Finanziatore.idFinanziatore)) > 1 "
-        ' Every copy of a repeated idFinanziatore is deleted, none is kept, so such funders only
-        ' come back through the later insert and loop.
+        vbCrLf & " WHERE (idFinanziatore = Finanziatore.idFinanziatore) AND (IdFinanziatoreComodo < Finanziatore.IdFinanziatoreComodo)) > 0 "
+        ' The copy of a repeated idFinanziatore with the lowest IdFinanziatoreComodo is kept and the
+        ' other copies are deleted.
         cn.Execute(sql)
         sql = "Delete FROM  [" & DbSource & "].[dbo].[finanziatore] WHERE  " &
        "(SELECT   COUNT(idFinanziatore) AS Conta"
         sql = sql & vbCrLf & " FROM [" & DbSource & "].[dbo].[finanziatore] AS F" &
-        vbCrLf & " WHERE (idFinanziatore = Finanziatore.idFinanziatore)) > 1 "
+        vbCrLf & " WHERE (idFinanziatore = Finanziatore.idFinanziatore) AND (IdFinanziatoreComodo < Finanziatore.IdFinanziatoreComodo)) > 0 "
         cn_Synchro.Execute(sql)
 
         ' fine togliere duplicati
@@ -94,7 +94,8 @@ Partial Module ImportaInHq1
         End If
 
         If Is_Coordinamento = True And Id_SedeGlobale <> Id_sede Then
-            sSql = sSql & vbCrLf & " where idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
+            If Id_SedeGlobale = 1 Then sSql = sSql & vbCrLf & " and " Else sSql = sSql & vbCrLf & " where "
+            sSql = sSql & vbCrLf & " idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
         End If
         rrcd0.Open(sSql, CnS, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         If Not rrcd0.EOF Then
@@ -243,6 +244,11 @@ errori:
         Exit Sub
 errori:
         MsgBox(Err.Description)
-        Resume Next
+        If rrcd1.State = ObjectStateEnum.adStateOpen Then
+            If rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        If rrcd0.State = ObjectStateEnum.adStateOpen Then rrcd0.Close()
+        If CnS.State = ObjectStateEnum.adStateOpen Then CnS.Close()
     End Sub
 End Module
