@@ -1,9 +1,8 @@
 Imports ADODB
 Partial Module ImportaInHq1
     Public Sub Import_Acquisti(ByRef DbOut As String, ByRef DbSource As String)
-        ' Any error shows its message and execution resumes at the following statement, so a
-        ' failed step does not stop the loop over the sedi. The synchronisation log entry is still
-        ' written for that sede.
+        ' Any error shows its message and stops the import. The open recordsets and the connection
+        ' are closed, and no synchronisation log entry is written for that sede.
         On Error GoTo errori
         Dim Passo As Double, Avg As Double
         ' Doubling "]" keeps each database name valid inside the [ ] brackets of the generated
@@ -299,10 +298,17 @@ Partial Module ImportaInHq1
             AggiornaSynchro(Id_SedeGlobale, "Import in " & DbOut & " Acquisti - Sede " & C_Sede, "")
         Next
 exiterr:
+        On Error Resume Next
+        If rrcd1.State <> ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        If rrcd0.State <> ObjectStateEnum.adStateClosed Then rrcd0.Close()
+        If CnS.State <> ObjectStateEnum.adStateClosed Then CnS.Close()
         Exit Sub
 errori:
         MsgBox(Err.Description)
-        Resume Next
+        Resume exiterr
 
     End Sub
 
