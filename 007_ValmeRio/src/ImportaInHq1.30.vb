@@ -174,7 +174,7 @@ Partial Module ImportaInHq1
 		sSql = sSql & vbCrLf & " WHERE NOT  (Select IdGruppi   "
 		sSql = sSql & vbCrLf & " from [" & DbSource & "].[dbo].[gruppicoge]"
 		sSql = sSql & vbCrLf & " where IdGruppo =  [" & DbOut & "].[dbo].[gruppicoge].[IdGruppo]) IS NULL"
-		Call SalvaInTxtComando(sql)
+		Call SalvaInTxtComando(sSql)
 		
 		CreaEseguiSpImport(sSql)
 		sSql = "UPDATE [" & DbOut & "].[dbo].[gruppicoge] SET"
