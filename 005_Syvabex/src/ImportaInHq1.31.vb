@@ -63,12 +63,15 @@ Module ImportaInHq1
         If errorImp = True Then
 
             CnS.Open(StringaSynchro)
-            ' This select applies only the idsedelocale > 1 filter. The F_Coordinamento condition
-            ' used by the bulk insert is not added here.
+            ' This select applies the idsedelocale > 1 filter and the F_Coordinamento condition used
+            ' by the bulk insert.
             Ssql = "select * from funzione"
             If Id_SedeGlobale = 1 Then
                 Ssql = Ssql & vbCrLf & " where "
                 Ssql = Ssql & vbCrLf & " idsedelocale > 1 "
+            End If
+            If F_Coordinamento(Id_SedeGlobale) <> VariabiliComuni.Id_sede Then
+                Ssql = Ssql & vbCrLf & If(Id_SedeGlobale = 1, " and ", " where ") & " idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
             End If
             rrcd0.Open(Ssql, CnS, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
@@ -387,6 +390,9 @@ errore:
             If Id_SedeGlobale = 1 Then
                 Ssql = Ssql & vbCrLf & " where "
                 Ssql = Ssql & vbCrLf & " idsedelocale > 1 "
+            End If
+            If F_Coordinamento(Id_SedeGlobale) <> VariabiliComuni.Id_sede Then
+                Ssql = Ssql & vbCrLf & If(Id_SedeGlobale = 1, " and ", " where ") & " idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
             End If
             rrcd0.Open(Ssql, CnS, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 

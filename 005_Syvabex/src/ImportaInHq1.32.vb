@@ -61,6 +61,9 @@ Partial Module ImportaInHq1
                 Ssql = Ssql & vbCrLf & " where "
                 Ssql = Ssql & vbCrLf & " idsedelocale > 1 "
             End If
+            If F_Coordinamento(Id_SedeGlobale) And Not Id_SedeGlobale = Id_sede Then
+                Ssql = Ssql & vbCrLf & If(Id_SedeGlobale = 1, " and ", " where ") & " idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
+            End If
             rrcd0.Open(Ssql, CnS, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             Dim v1 As Double
             Dim v2 As Double

@@ -193,6 +193,9 @@ errori:
                 Ssql = Ssql & vbCrLf & " where "
                 Ssql = Ssql & vbCrLf & " idsedelocale > 1 "
             End If
+            If F_Coordinamento(Id_SedeGlobale) And Id_SedeGlobale <> Id_sede Then
+                Ssql = Ssql & vbCrLf & If(Id_SedeGlobale = 1, " and ", " where ") & " idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
+            End If
 
             rrcd0.Open(Ssql, CnS, 1, 2)
 

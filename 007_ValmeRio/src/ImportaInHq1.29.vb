@@ -202,10 +202,13 @@ errori:
         If errorImp = True Then
             CnS.Open(StringaSynchro)
             sSql = "select * from funzione"
-            ' Only the Id_SedeGlobale = 1 filter is applied to this recordset.
+            ' The same Id_SedeGlobale = 1 and coordination filters as the bulk insert are applied.
             If Id_SedeGlobale = 1 Then
                 sSql = sSql & vbCrLf & " where "
                 sSql = sSql & vbCrLf & " idsedelocale > 1 "
+            End If
+            If Is_Coordinamento = True And Id_SedeGlobale <> Id_sede Then
+                sSql = sSql & vbCrLf & If(Id_SedeGlobale = 1, " and ", " where ") & " idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
             End If
             rrcd0.Open(sSql, CnS, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
             If Not rrcd0.EOF Then

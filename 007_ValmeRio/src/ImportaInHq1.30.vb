@@ -96,6 +96,9 @@ Partial Module ImportaInHq1
 				sSql = sSql & vbCrLf & " where "
 				sSql = sSql & vbCrLf & " idsedelocale > 1 "
 			End If
+			If Is_Coordinamento = True And Id_SedeGlobale <> Id_sede Then
+				sSql = sSql & vbCrLf & If(Id_SedeGlobale = 1, " and ", " where ") & " idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
+			End If
 			
 			rrcd0.Open(sSql, CnS, 1, 2)
 			If rrcd0.EOF = False Then

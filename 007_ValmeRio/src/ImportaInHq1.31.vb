@@ -64,12 +64,15 @@ Partial Module ImportaInHq1
 
             CnS.Open(StringaSynchro)
 
-            ' Only the Id_SedeGlobale = 1 filter is applied here, not the coordination filter used
-            ' in the bulk insert.
+            ' The same Id_SedeGlobale = 1 and coordination filters used in the bulk insert are
+            ' applied here.
             sSql = "select * from indirizzomail"
             If Id_SedeGlobale = 1 Then
                 sSql = sSql & vbCrLf & " where "
                 sSql = sSql & vbCrLf & " idsedelocale > 1 "
+            End If
+            If Is_Coordinamento = True And Id_SedeGlobale <> id_sede Then
+                sSql = sSql & vbCrLf & If(Id_SedeGlobale = 1, " and ", " where ") & " idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
             End If
 
             rrcd0.Open(sSql, CnS, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
@@ -92,7 +95,7 @@ Partial Module ImportaInHq1
             End If
             ' On an empty source rrcd0 is at EOF, so the loop body never runs and the step size is
             ' never used.
-            Do While Not rrcd0.EOF
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
 
                 sSql = "select * from "
                 sSql = sSql & vbCrLf & " indirizzomail"
@@ -113,6 +116,7 @@ Partial Module ImportaInHq1
                 rrcd1.Fields("idsede").Value = rrcd0.Fields("idsede").Value
                 rrcd1.Fields("idprogetto").Value = rrcd0.Fields("idprogetto").Value
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
                 ' Resets to 0 instead of exceeding Maximum, because setting a ProgressBar Value
                 ' above Maximum raises an error.
@@ -191,11 +195,15 @@ errorImport:
 
             CnS.Open(StringaSynchro)
 
-            ' As in the mail routine, only the Id_SedeGlobale = 1 filter applies in the fallback.
+            ' As in the mail routine, the Id_SedeGlobale = 1 and coordination filters of the bulk
+            ' insert apply in the fallback.
             sSql = "select * from info_amministrative"
             If Id_SedeGlobale = 1 Then
                 sSql = sSql & vbCrLf & " where "
                 sSql = sSql & vbCrLf & " idsedelocale > 1 "
+            End If
+            If Is_Coordinamento = True And Id_SedeGlobale <> id_sede Then
+                sSql = sSql & vbCrLf & If(Id_SedeGlobale = 1, " and ", " where ") & " idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
             End If
 
             rrcd0.Open(sSql, CnS, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
