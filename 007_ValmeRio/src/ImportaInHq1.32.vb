@@ -130,16 +130,22 @@ Partial Module ImportaInHq1
             rrcd0.Close()
             CnS.Close()
         End If
-        ' This is logged whether or not the fallback ran or errors were shown.
+        ' This is logged whether or not the fallback ran. An error leaves it unlogged.
         AggiornaSynchro(Id_SedeGlobale, "Import in " & DbOut & " Note Debito - dettagli", "")
         Exit Sub
 errori:
 
 
-        ' Resume Next continues with the statement after the failing one. An error therefore shows
-        ' a message and the import carries on, and the synchronization is still logged.
+        ' An error shows a message, closes what is open and stops the import, so the
+        ' synchronization is not logged.
         MsgBox(Err.Description)
-        Resume Next
+        If rrcd1.State = ADODB.ObjectStateEnum.adStateOpen Then
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        If rrcd0.State = ADODB.ObjectStateEnum.adStateOpen Then rrcd0.Close()
+        If CnS.State = ADODB.ObjectStateEnum.adStateOpen Then CnS.Close()
+        Exit Sub
     End Sub
 
     ''' <summary>
@@ -349,9 +355,15 @@ errori:
 errori:
 
 
-        ' Resume Next keeps the import running after an error, so the log call still runs.
+        ' An error stops the import after closing what is open, so the log call does not run.
         MsgBox(Err.Description)
-        Resume Next
+        If rrcd1.State = ADODB.ObjectStateEnum.adStateOpen Then
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        If rrcd0.State = ADODB.ObjectStateEnum.adStateOpen Then rrcd0.Close()
+        If CnS.State = ADODB.ObjectStateEnum.adStateOpen Then CnS.Close()
+        Exit Sub
     End Sub
 
 End Module
