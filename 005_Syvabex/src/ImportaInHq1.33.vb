@@ -316,7 +316,7 @@ ERR_NotaIntestazione:
             Ssql = Ssql & vbCrLf & " idsedelocale > 1 "
         End If
         If F_Coordinamento(Id_SedeGlobale) And (Not Id_SedeGlobale = Id_sede) Then
-            Ssql = Ssql & vbCrLf & " where idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
+            Ssql = Ssql & vbCrLf & If(Id_SedeGlobale = 1, " and", " where") & " idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
         End If
         rrcd0.Open(Ssql, CnS, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If Not rrcd0.EOF Then

@@ -179,7 +179,7 @@ errori:
                 sSql = sSql & vbNewLine & " idsedelocale > 1"
             End If
             If Is_Coordinamento And Identificasede.Id_SedeGlobale <> Id_sede Then
-                sSql = sSql & vbNewLine & " where idsedelocale > 1 and not idsedelocale = " & Identificasede.Id_SedeGlobale
+                sSql = sSql & vbNewLine & If(Identificasede.Id_SedeGlobale = 1, " and", " where") & " idsedelocale > 1 and not idsedelocale = " & Identificasede.Id_SedeGlobale
             End If
 
             rrcd0.Open(sSql, CnS, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
