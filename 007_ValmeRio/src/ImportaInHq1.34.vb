@@ -342,6 +342,7 @@ Partial Module ImportaInHq1
             sql = vbCrLf & "" & " DROP PROCEDURE " & "Sp_ImpTabella" & NomePc & vbCrLf
             cn.Execute(sql)
             ' From here on, failures jump to NextP instead of the general handler.
+            t = 0
             On Error GoTo NextP
             requery = vbCrLf
             requery = requery & "" & "CREATE PROCEDURE [" & "Sp_ImpTabella" & NomePc & "]" & vbCrLf
@@ -349,6 +350,7 @@ Partial Module ImportaInHq1
             requery = requery & "BEGIN " & vbCrLf
             requery = requery & sSql & vbCrLf
             requery = requery & "End " & vbCrLf
+RiprovaCrea:
             cn.Execute(requery)
             ChiudeImport = DataSap
             ' Only the first 150 characters of the query are kept for the sync record.
@@ -366,17 +368,19 @@ NextP:
             ElseIf v = 12 Then
                 v = 6
             End If
-            GoTo EndP
+            Resume RiprovaImp
 RiprovaImp:
             '--- in memoria
             t = t + 1
-            If t < 4 Then GoTo EndP
+            If t < 4 Then GoTo RiprovaCrea
+            On Error GoTo errImp
             Import_partitadoppiaPerData(DbSource, C_Sede)
-            GoTo EndP
+            GoTo SaltaP
 EndP:
-            ' Every path through the error labels ends here, and this is where the copy actually
-            ' runs.
+            ' After the procedure is created, this is where the copy actually runs.
             cn.Execute("Sp_ImpTabella" & NomePc)
+SaltaP:
+            On Error GoTo errImp
             ' For every office except the head office, delete entries after its defined date that
             ' have an earlier row with the same NumeroTransazione and IdSede. Only the
             ' earliest-dated copy of each transaction number survives. For example, transaction 42
