@@ -129,7 +129,7 @@ Partial Module ImportaInHq1
         ''Import solo partite del bilancio inizio primo anno esercizio sino alla data esercizio la data di importazione
         ';-----------------------------------
 
-        On Error Resume Next
+        On Error GoTo Errore_Handler
 
         '*************** inizio Partita Doppia********************************************************************************
         sSql = "INSERT INTO [" & Replace(DbOut, "]", "]]") & "].[dbo].[partitadoppia] ("
@@ -285,8 +285,8 @@ Partial Module ImportaInHq1
         sSql = sSql & vbCrLf & " dataTransazione  < " & StringaData(F_DataEsercizio())
 
         ' Rows already present in DbOut are not checked for, so each call inserts every matching
-        ' source row again. An insert error is passed over silently, and the sync is still
-        ' recorded below.
+        ' source row again. An insert error is shown to the user, and the sync is then not
+        ' recorded.
         cn.Execute(sSql)
 
         ' dt is the fiscal date converted to text with CStr. That text goes into both the sync
@@ -299,7 +299,7 @@ Partial Module ImportaInHq1
         Exit Sub
 Errore_Handler:
         MsgBox(Err.Description)
-        Resume Next
+        Exit Sub
 
     End Sub
 
