@@ -65,7 +65,7 @@ Partial Module ImportaInHq1
 ' is checked again on each return.
 Label_A_A:
         Do While DataOperazioneInizioMeseSucc <= DataMaxDefinitivo
-            Ssql = Ssql & vbCrLf & "INSERT INTO [" & Nome_Db & "].[dbo].[partitadoppia] ("
+            Ssql = vbCrLf & "INSERT INTO [" & Nome_Db & "].[dbo].[partitadoppia] ("
             Ssql = Ssql & vbCrLf & "NumeroTransazioneTemp"
             Ssql = Ssql & vbCrLf & " ,NumeroTransazione"
             Ssql = Ssql & vbCrLf & " ,DataTransazione"

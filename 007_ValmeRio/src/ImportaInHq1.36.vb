@@ -70,7 +70,7 @@ Partial Module ImportaInHq1
 ContinuaImport:
         Do While DaData <= AData
 
-            sSql = sSql & vbCrLf & "INSERT INTO [" & Nome_Db & "].[dbo].[partitadoppia] ("
+            sSql = vbCrLf & "INSERT INTO [" & Nome_Db & "].[dbo].[partitadoppia] ("
             sSql = sSql & vbCrLf & "NumeroTransazioneTemp"
             sSql = sSql & vbCrLf & " ,NumeroTransazione"
             sSql = sSql & vbCrLf & " ,DataTransazione"
