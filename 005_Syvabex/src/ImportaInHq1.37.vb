@@ -179,7 +179,7 @@ errori:
             Ssql = Ssql & vbCrLf & " and "
         End If
         Ssql = Ssql & vbCrLf & " NOT Exists ( select ComodoAutoNumberSede  "
-        Ssql = Ssql & vbCrLf & " from [" & DbOut & "].[dbo].[PercipientiTesta]"
+        Ssql = Ssql & vbCrLf & " from [" & DbOut & "].[dbo].[PercipientiDettaglio]"
         Ssql = Ssql & vbCrLf & " where "
         Ssql = Ssql & vbCrLf & " ComodoAutoNumberSede = [" & DbSource & "].[dbo].[PercipientiDettaglio].ComodoAutoNumberSede"
         Ssql = Ssql & vbCrLf & ")"
@@ -318,7 +318,7 @@ errori:
                 Ssql = Ssql & vbCrLf & " idsedelocale > 1 "
             End If
             If F_Coordinamento(Id_SedeGlobale) And Id_SedeGlobale <> Id_sede Then
-                Ssql = Ssql & vbCrLf & " where idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
+                Ssql = Ssql & vbCrLf & If(Id_SedeGlobale = 1, " and", " where") & " idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
             End If
 
             rrcd0.Open(Ssql, CnS, 1, 2)

@@ -147,7 +147,7 @@ errHandler:
         End If
 
         sSql = sSql & vbCrLf & " NOT Exists ( select ComodoAutoNumberSede  "
-        sSql = sSql & vbCrLf & " from [" & DbOut & "].[dbo].[PercipientiTesta]"
+        sSql = sSql & vbCrLf & " from [" & DbOut & "].[dbo].[PercipientiDettaglio]"
         sSql = sSql & vbCrLf & " where "
         sSql = sSql & vbCrLf & " ComodoAutoNumberSede = [" & DbSource & "].[dbo].[PercipientiDettaglio].ComodoAutoNumberSede"
         sSql = sSql & vbCrLf & ")"
@@ -282,7 +282,7 @@ errHandler:
             End If
 
             If Is_Coordinamento And Not (Id_SedeGlobale = Id_sede) Then
-                sSql = sSql & vbCrLf & " where idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
+                sSql = sSql & vbCrLf & If(Id_SedeGlobale = 1, " and", " where") & " idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
             End If
             rrcd0.Open(sSql, CnS, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
             If Not rrcd0.EOF Then
