@@ -41,8 +41,8 @@ Partial Module ImportaInHq1
             Ssql = Ssql & vbCrLf & " and "
         End If
         ' Each optional clause ends in " and ", so this condition always completes the WHERE.
-        ' Branches are listed by dataTransazione, while rows are copied by DataPercipienti.
-        Ssql = Ssql & vbCrLf & " dataTransazione  > " & StringaData(F_DataBilancio)
+        ' Branches are listed by DataPercipienti, the same column the rows are copied by.
+        Ssql = Ssql & vbCrLf & " DataPercipienti  > " & StringaData(F_DataBilancio)
         Ssql = Ssql & vbCrLf & " group by idsedelocale "
         rrcd0.Open(Ssql, CnS, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         NumInd = 0

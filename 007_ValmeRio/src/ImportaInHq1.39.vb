@@ -38,9 +38,9 @@ Partial Module ImportaInHq1
             sSql = sSql & vbCrLf & " idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
             sSql = sSql & vbCrLf & " and "
         End If
-        ' The office list is filtered on dataTransazione, while the copy below filters on
-        ' DataPercipienti.
-        sSql = sSql & vbCrLf & " dataTransazione  > " & StringaData(F_DataBilancio)
+        ' The office list is filtered on DataPercipienti, the same column the copy below filters
+        ' on.
+        sSql = sSql & vbCrLf & " DataPercipienti  > " & StringaData(F_DataBilancio)
 
         sSql = sSql & vbCrLf & " group by idsedelocale "
 
