@@ -114,6 +114,12 @@ Partial Module ImportaInHq1
         sSql = "select * from AcquistiPagamenti"
 
         sSql = sSql & vbCrLf & " where "
+        sSql = sSql & vbCrLf & " Exists ( select IdAcquisto  "
+        sSql = sSql & vbCrLf & " from [" & DbOut & "].[dbo].[Acquisti]"
+        sSql = sSql & vbCrLf & " where "
+        sSql = sSql & vbCrLf & " IdAcquisto = AcquistiPagamenti.IdAcquisto"
+        sSql = sSql & vbCrLf & ")"
+        sSql = sSql & vbCrLf & " and "
 
         If Id_SedeGlobale = 1 Then
             If LaDataDefSede(C_Sede) < F_DataBilancio() Then
