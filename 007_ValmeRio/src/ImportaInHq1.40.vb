@@ -165,12 +165,16 @@ Partial Module ImportaInHq1
             rrcd0.Close()
             CnS.Close()
         End If
-        ' The sync is logged after either path, including after errors that were resumed.
+        ' The sync is logged after either path, including after row errors that were resumed.
         AggiornaSynchro(Id_SedeGlobale, "Import in " & DbOut & " Percipienti - Pagamenti", "")
 
         Exit Sub
 errori:
         MsgBox(Err.Description)
+        If errorImp = True And (CnS.State = ADODB.ObjectStateEnum.adStateClosed Or rrcd0.State = ADODB.ObjectStateEnum.adStateClosed) Then
+            If CnS.State <> ADODB.ObjectStateEnum.adStateClosed Then CnS.Close()
+            Exit Sub
+        End If
         ' Execution continues after the failing statement, so one bad row does not stop the loop.
         Resume Next
 
