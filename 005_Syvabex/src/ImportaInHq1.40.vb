@@ -169,11 +169,11 @@ Partial Module ImportaInHq1
                 Ssql = Ssql & vbCrLf & " idContatto = " & rrcd0.Fields("idContatto").Value
                 Ssql = Ssql & vbCrLf & " and "
                 Ssql = Ssql & vbCrLf & " anno = " & rrcd0.Fields("Anno").Value
+                If Not IsDBNull(rrcd0.Fields("ComodoAutoNumberSede").Value) Then Ssql = Ssql & vbCrLf & " and ComodoAutoNumberSede = " & rrcd0.Fields("ComodoAutoNumberSede").Value
 
-                ' The target row is matched by contact and year only, through the connection cn.
-                ' If one exists, its fields are overwritten; otherwise a new row is added. Several
-                ' source rows with the same contact and year therefore all write to the same
-                ' target row.
+                ' The target row is matched by contact, year and ComodoAutoNumberSede, through the
+                ' connection cn. If one exists, its fields are overwritten; otherwise a new row is
+                ' added, so several staff rows of one contact and year are each kept.
                 rrcd1.Open(Ssql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
                 If rrcd1.EOF = True Then
                     rrcd1.AddNew()

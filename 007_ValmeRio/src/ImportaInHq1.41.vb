@@ -167,9 +167,10 @@ Partial Module ImportaInHq1
                 sSql = sSql & vbCrLf & " idContatto = " & rrcd0.Fields("idContatto").Value
                 sSql = sSql & vbCrLf & " and "
                 sSql = sSql & vbCrLf & " anno = " & rrcd0.Fields("Anno").Value
+                If Not IsDBNull(rrcd0.Fields("ComodoAutoNumberSede").Value) Then sSql = sSql & vbCrLf & " and ComodoAutoNumberSede = " & rrcd0.Fields("ComodoAutoNumberSede").Value
                 ' This lookup runs on cn, not cDest. Every row in rrcd0 has the same contact and
-                ' year, so each pass finds the same existing row and overwrites it, or adds a row
-                ' when none matches.
+                ' year, so the lookup also matches on ComodoAutoNumberSede; each pass overwrites
+                ' the row with that key, or adds a row when none matches.
                 rrcd1.Open(sSql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                 If rrcd1.EOF Then
                     rrcd1.AddNew()
