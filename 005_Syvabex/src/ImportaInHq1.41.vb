@@ -246,6 +246,21 @@ Partial Module ImportaInHq1
                 rrcd1.Fields("Successivo").Value = rrcd0.Fields("Successivo").Value
                 rrcd1.Fields("IdRisorsa").Value = rrcd0.Fields("IdRisorsa").Value
                 rrcd1.Fields("IdSedeCompetenza").Value = rrcd0.Fields("IdSedeCompetenza").Value
+                rrcd1.Fields("IdContoRec").Value = rrcd0.Fields("IdContoRec").Value
+                rrcd1.Fields("SpeseP").Value = rrcd0.Fields("SpeseP").Value
+                rrcd1.Fields("Spese1").Value = rrcd0.Fields("Spese1").Value
+                rrcd1.Fields("Spese2").Value = rrcd0.Fields("Spese2").Value
+                rrcd1.Fields("Spese3").Value = rrcd0.Fields("Spese3").Value
+                rrcd1.Fields("Spese4").Value = rrcd0.Fields("Spese4").Value
+                rrcd1.Fields("Spese5").Value = rrcd0.Fields("Spese5").Value
+                rrcd1.Fields("Spese6").Value = rrcd0.Fields("Spese6").Value
+                rrcd1.Fields("Spese7").Value = rrcd0.Fields("Spese7").Value
+                rrcd1.Fields("Spese8").Value = rrcd0.Fields("Spese8").Value
+                rrcd1.Fields("Spese9").Value = rrcd0.Fields("Spese9").Value
+                rrcd1.Fields("Spese10").Value = rrcd0.Fields("Spese10").Value
+                rrcd1.Fields("Spese11").Value = rrcd0.Fields("Spese11").Value
+                rrcd1.Fields("Spese12").Value = rrcd0.Fields("Spese12").Value
+                rrcd1.Fields("SpeseD").Value = rrcd0.Fields("SpeseD").Value
 
                 ' The target recordset is closed on every pass because it is reopened with the
                 ' next row's key.

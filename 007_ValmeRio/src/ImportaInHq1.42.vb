@@ -169,7 +169,7 @@ Partial Module ImportaInHq1
                 ImportaParziale.ProgressBar1.Value = i
             End If
             ' An empty source skips the loop, and the progress bar is never shown.
-            Do While rrcd0.EOF = False
+            Do While rrcd0.State = ObjectStateEnum.adStateOpen AndAlso rrcd0.EOF = False
 
                 sSql = "select * from "
                 sSql = sSql & vbCrLf & " PrevisionaleAnno"
@@ -193,8 +193,7 @@ Partial Module ImportaInHq1
                 If rrcd1.EOF = True Then
                     rrcd1.AddNew()
                 End If
-                ' This path does not write IdContoRec or the Spese columns, unlike the bulk
-                ' insert.
+                ' This path writes the same columns as the bulk insert.
                 rrcd1!idproposta = rrcd0!idproposta
                 rrcd1!DescrizioneAttività = rrcd0!DescrizioneAttività
                 rrcd1!Anno = rrcd0!Anno
@@ -217,7 +216,23 @@ Partial Module ImportaInHq1
                 rrcd1!Successivo = rrcd0!Successivo
                 rrcd1!idRisorsa = rrcd0!idRisorsa
                 rrcd1!IdSedeCompetenza = rrcd0!IdSedeCompetenza
+                rrcd1!IdContoRec = rrcd0!IdContoRec
+                rrcd1!SpeseP = rrcd0!SpeseP
+                rrcd1!Spese1 = rrcd0!Spese1
+                rrcd1!Spese2 = rrcd0!Spese2
+                rrcd1!Spese3 = rrcd0!Spese3
+                rrcd1!Spese4 = rrcd0!Spese4
+                rrcd1!Spese5 = rrcd0!Spese5
+                rrcd1!Spese6 = rrcd0!Spese6
+                rrcd1!Spese7 = rrcd0!Spese7
+                rrcd1!Spese8 = rrcd0!Spese8
+                rrcd1!Spese9 = rrcd0!Spese9
+                rrcd1!Spese10 = rrcd0!Spese10
+                rrcd1!Spese11 = rrcd0!Spese11
+                rrcd1!Spese12 = rrcd0!Spese12
+                rrcd1!SpeseD = rrcd0!SpeseD
                 rrcd1.Update()
+                If rrcd1.State = ObjectStateEnum.adStateOpen AndAlso rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 ' Closing each time lets rrcd1 be reopened for the next source row.
                 rrcd1.Close()
 
@@ -370,7 +385,7 @@ WhoErr:
                 ImportaParziale.ProgressBar1.Value = i
             End If
 
-            Do While rrcd0.EOF = False
+            Do While rrcd0.State = ObjectStateEnum.adStateOpen AndAlso rrcd0.EOF = False
 
                 sSql = "select * from "
                 sSql = sSql & vbCrLf & " PrevisionaleDebiti"
