@@ -368,10 +368,12 @@ Partial Module ImportaInHq1
             If Not IsDBNull(rrcd0!DateReportLocked.Value) Then
                 If Not IsDBNull(rrcd1!DateReportLocked.Value) Then
                     If CDate(rrcd1!DateReportLocked) < CDate(rrcd0!DateReportLocked) Then
+                        AggiornaLggReportLocked(CDbl(rrcd0!id), CDate(rrcd1!DateReportLocked), CDate(rrcd0!DateReportLocked), DbOut, DbSource)
                         rrcd1!DateReportLocked = rrcd0!DateReportLocked
                     End If
                 Else
                     If Not IsDBNull(rrcd0!DateReportLocked) Then
+                        AggiornaLggReportLocked(CDbl(rrcd0!id), F_DataMinProgetto(CDbl(rrcd0!id)), CDate(rrcd0!DateReportLocked), DbOut, DbSource)
                         rrcd1!DateReportLocked = rrcd0!DateReportLocked
                     End If
                 End If
@@ -423,7 +425,8 @@ Partial Module ImportaInHq1
 
 
             rrcd1.Open(Ssql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
-
+            Dim Trovato As Boolean = Not rrcd1.EOF
+            Dim DclNull As Boolean = False
 
             If Not rrcd1.EOF Then
                 If Not IsDBNull(rrcd1!DateReportLocked) Then
@@ -434,17 +437,20 @@ Partial Module ImportaInHq1
                         rrcd1!DateReportLocked = rrcd0!DateReportLocked
                     End If
                 Else
+                    DclNull = True
                     rrcd1!DateReportLocked = rrcd0!DateReportLocked
                 End If
+                'Puntellamento sull'update()
+                rrcd1.Update()
             End If
-            'Puntellamento sull'update()
-            rrcd1.Update()
 
-            IdProgetto = rrcd1!ID
+            ' The ID is read from the source record, which matches the destination ID.
+            IdProgetto = rrcd0!id
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
             rrcd1.Close()
             'DataMinore
-            If Not IsDBNull(DataLoad) Then
-                If IsDBNull(DataMinProgetto) Then
+            If Trovato Then
+                If DclNull Then
                     DataMinProgetto = F_DataMinProgetto(IdProgetto)
                     AggiornaLggReportLocked(IdProgetto, DataMinProgetto, DataLoad, DbOut, DbSource)
                 Else

@@ -297,10 +297,12 @@ Partial Module ImportaInHq1
                 If Not IsDBNull(rrcd1("DateReportLocked").Value) Then
                     If CDate(rrcd1("DateReportLocked").Value) <
                             CDate(rrcd0("DateReportLocked").Value) Then
+                        AggiornaLggReportLocked(CDbl(rrcd0("id").Value), CDate(rrcd1("DateReportLocked").Value), CDate(rrcd0("DateReportLocked").Value), DbOut, DbSource)
                         rrcd1("DateReportLocked").Value = rrcd0("DateReportLocked").Value
                     End If
                 Else
                     If Not IsDBNull(rrcd0("DateReportLocked").Value) Then
+                        AggiornaLggReportLocked(CDbl(rrcd0("id").Value), F_DataMinProgetto(CDbl(rrcd0("id").Value)), CDate(rrcd0("DateReportLocked").Value), DbOut, DbSource)
                         rrcd1("DateReportLocked").Value = rrcd0("DateReportLocked").Value
                     End If
                 End If
@@ -332,7 +334,7 @@ Partial Module ImportaInHq1
         End If
         Do While Not rrcd0.EOF
             ' kl always holds the source date of the current record. Ak is set only when the
-            ' head-office row has a date, so otherwise it keeps the value from an earlier record.
+            ' head-office row has a date; DclNull tells when it had none.
             kl = rrcd0("DateReportLocked").Value
             'completa progetto
             Ssql = "select * from "
@@ -341,6 +343,8 @@ Partial Module ImportaInHq1
             Ssql = Ssql & vbCrLf & " ID = " & rrcd0("id").Value
             rrcd1.Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset,
                        ADODB.LockTypeEnum.adLockPessimistic)
+            Dim Trovato As Boolean = Not rrcd1.EOF
+            Dim DclNull As Boolean = False
             If Not rrcd1.EOF Then
 
                 If Not IsDBNull(rrcd1("DateReportLocked").Value) Then
@@ -353,17 +357,18 @@ Partial Module ImportaInHq1
                             rrcd0("DateReportLocked").Value
                     End If
                 Else
+                    DclNull = True
                     rrcd1("DateReportLocked").Value =
                         rrcd0("DateReportLocked").Value
                 End If
+                rrcd1.Update()
             End If
-            rrcd1.Update()
-            ' The ID is read before Close because the fields of a closed recordset can no longer
-            ' be read.
-            Ay = rrcd1("ID").Value
+            ' The ID is read from the source record, which matches the destination ID.
+            Ay = rrcd0("id").Value
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
             rrcd1.Close()
-            If Not IsDBNull(kl) Then
-                If IsDBNull(Ak) Then
+            If Trovato Then
+                If DclNull Then
                     Ak = F_DataMinProgetto(Ay)
                     AggiornaLggReportLocked(Ay, Ak, kl, DbOut, DbSource)
                 Else

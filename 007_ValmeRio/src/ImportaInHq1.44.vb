@@ -221,10 +221,10 @@ Partial Module ImportaInHq1
         ' FieldPrev = 0. Running this one first would exclude every row it switches to nonzero.
         sSql = "UPDATE [" & DbOut & "].[dbo].[progetti] SET FieldPrev= "
         sSql = sSql & vbCrLf & " (SELECT  FieldPrev from [" & DbSource & "].[dbo].[progetti]"
-        sSql = sSql & vbCrLf & "     WHERE FieldPrev = 0 And ID  = [" & DbOut & "].[dbo].[progetti].ID)"
+        sSql = sSql & vbCrLf & "     WHERE ID  = [" & DbOut & "].[dbo].[progetti].ID)"
         sSql = sSql & vbCrLf & " WHERE NOT "
         sSql = sSql & vbCrLf & "(SELECT  FieldPrev from [" & DbSource & "].[dbo].[progetti]"
-        sSql = sSql & vbCrLf & "     WHERE FieldPrev = 0 And ID  = [" & DbOut & "].[dbo].[progetti].ID)"
+        sSql = sSql & vbCrLf & "     WHERE ID  = [" & DbOut & "].[dbo].[progetti].ID)"
         sSql = sSql & vbCrLf & " IS NULL AND FieldPrev = 0 "
 
         CreaEseguiSpImport(sSql)
@@ -250,7 +250,7 @@ Partial Module ImportaInHq1
 
             Coord = F_Coordinamento(Id_SedeGlobale)
 
-            If Coord And Not Id_SedeGlobale = Id_sede Then
+            If Coord And Not Id_SedeGlobale = Id_sede And Not Id_SedeGlobale = 1 Then
 
                 sSql = sSql & vbCrLf & " where idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
 
@@ -300,6 +300,8 @@ Partial Module ImportaInHq1
                 rrcd1!Idfinanziatore = rrcd0!Idfinanziatore
                 rrcd1!Type = rrcd0!Type
                 rrcd1!Number = rrcd0!Number
+                Dim Desco As String = rrcd0!Description
+                If Not IsDBNull(rrcd1!Description) Then Desco = rrcd1!Description
                 rrcd1!Description = rrcd0!Description
                 rrcd1!titolobreve = rrcd0!titolobreve
                 rrcd1!iddatestart = rrcd0!iddatestart
@@ -353,10 +355,12 @@ Partial Module ImportaInHq1
                     If Not IsDBNull(rrcd1!DateReportLocked.Value) Then
 
                         If CDate(rrcd1!DateReportLocked) < CDate(rrcd0!DateReportLocked) Then
+                            AggiornaLggReportLocked(CDbl(rrcd0!id), CDate(rrcd1!DateReportLocked), CDate(rrcd0!DateReportLocked), DbOut, DbSource)
                             rrcd1!DateReportLocked = rrcd0!DateReportLocked
                         End If
 
                     Else
+                        AggiornaLggReportLocked(CDbl(rrcd0!id), F_DataMinProgetto(CDbl(rrcd0!id)), CDate(rrcd0!DateReportLocked), DbOut, DbSource)
                         rrcd1!DateReportLocked = rrcd0!DateReportLocked
 
                     End If
@@ -364,7 +368,6 @@ Partial Module ImportaInHq1
                 End If
 
                 rrcd1.Update()
-                Dim Desco As String = rrcd1!Description
                 Dim Desc As String = rrcd0!Description
 
                 If Not Desc = Desco Then
@@ -442,6 +445,8 @@ Partial Module ImportaInHq1
             sSql = sSql & vbCrLf & " ID = " & rrcd0!id
 
             rrcd1.Open(sSql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+            Dim Trovato As Boolean = Not rrcd1.EOF
+            Dim DclNull As Boolean = False
 
             If Not rrcd1.EOF Then
 
@@ -456,22 +461,23 @@ Partial Module ImportaInHq1
 
 
                 Else
+                    DclNull = True
                     rrcd1!DateReportLocked = rrcd0!DateReportLocked
 
                 End If
 
+                rrcd1.Update()
+
             End If
 
-            rrcd1.Update()
-
-            ' The ID is read before Close, while the record is still available.
-            Dim Idp As Double = rrcd1!ID
+            ' The ID is read from the source record, which matches the destination ID.
+            Dim Idp As Double = rrcd0!id
 
             rrcd1.Close()
 
-            If Not IsDBNull(DCR) Then
+            If Trovato Then
 
-                If IsDBNull(DCL) Then
+                If DclNull Then
 
                     DCL = F_DataMinProgetto(Idp)
 
