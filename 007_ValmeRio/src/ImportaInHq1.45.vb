@@ -108,7 +108,7 @@ Partial Module ImportaInHq1
             sSql = sSql & vbCrLf & " idsedelocale > 1 "
         End If
         If Is_Coordinamento And Not Id_SedeGlobale = Id_sede Then
-            sSql = sSql & vbCrLf & " where idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
+            sSql = sSql & vbCrLf & If(Identificasede.Id_SedeGlobale = 1, " and", " where") & " idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
         End If
 
         rrcd0.Open(sSql, CnS, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
