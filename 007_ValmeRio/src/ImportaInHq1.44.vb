@@ -276,7 +276,7 @@ Partial Module ImportaInHq1
             End If
 
 
-            Do While Not rrcd0.EOF
+            Do While rrcd0.State = ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
 
 
                 sSql = "select * from "
@@ -395,6 +395,7 @@ Partial Module ImportaInHq1
 
                 rrcd1.Update()
 
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
 
                 ' Posiz goes back to 0 before a step would pass Maximum. This keeps Value inside
@@ -433,7 +434,7 @@ Partial Module ImportaInHq1
         End If
 
 
-        Do While Not rrcd0.EOF
+        Do While rrcd0.State = ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
 
             ' The query excludes NULL lock dates, so this conversion to Date always receives a
             ' value.
@@ -473,6 +474,7 @@ Partial Module ImportaInHq1
             ' The ID is read from the source record, which matches the destination ID.
             Dim Idp As Double = rrcd0!id
 
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
             rrcd1.Close()
 
             If Trovato Then

@@ -130,7 +130,7 @@ Partial Module ImportaInHq1
             ImportaParziale.ProgressBar1.Value = CInt(pTemp)
         End If
 
-        Do While Not rrcd0.EOF
+        Do While rrcd0.State = ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
             sSql = "select * from "
             sSql = sSql & vbCrLf & " progettiarchivio"
             sSql = sSql & vbCrLf & " where "
@@ -170,6 +170,7 @@ Partial Module ImportaInHq1
             rrcd1.Fields("PercOng").Value = rrcd0.Fields("PercOng").Value
             rrcd1.Fields("ContributoONG").Value = rrcd0.Fields("ContributoONG").Value
             rrcd1.Update()
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
             rrcd1.Close()
 
             ' The bar restarts from zero rather than passing Maximum, because a Value above

@@ -72,7 +72,7 @@ Partial Module ImportaInHq1
                 rrcd0.MoveFirst()
                 ImportaParziale.ProgressBar1.Value = progresso
             End If
-            While rrcd0.EOF = False
+            While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd0.EOF = False
 
                 sSql = "select * from "
                 sSql = sSql & vbCrLf & " ProgettiDipendenze"
@@ -88,6 +88,7 @@ Partial Module ImportaInHq1
                 rrcd1("id").Value = rrcd0("id").Value
                 rrcd1("idsede").Value = rrcd0("idsede").Value
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
                 ' Wraps back to 0 instead of letting the accumulated fractions push Value past
                 ' Maximum, which the ProgressBar rejects.
@@ -183,7 +184,7 @@ erroracapo:
                 rrcd0.MoveFirst()
                 ImportaParziale.ProgressBar1.Value = progresso
             End If
-            While rrcd0.EOF = False
+            While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd0.EOF = False
 
                 sSql = "select * from "
                 sSql = sSql & vbCrLf & " ProgettiReports"
@@ -208,6 +209,7 @@ erroracapo:
                 rrcd1("FundsRequest").Value = rrcd0("FundsRequest").Value
                 rrcd1("CashRequest").Value = rrcd0("CashRequest").Value
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
                 If progresso + monitor > ImportaParziale.ProgressBar1.Maximum Then
                     progresso = 0
@@ -284,7 +286,7 @@ erroracapo:
                 rrcd0.MoveFirst()
                 ImportaParziale.ProgressBar1.Value = progresso
             End If
-            While rrcd0.EOF = False
+            While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd0.EOF = False
 
                 sSql = "select * from "
                 sSql = sSql & vbCrLf & " ProgettiSedi"
@@ -301,6 +303,7 @@ erroracapo:
                 rrcd1("idprogetto").Value = rrcd0("idprogetto").Value
                 rrcd1("idsede").Value = rrcd0("idsede").Value
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
                 If progresso + monitor > ImportaParziale.ProgressBar1.Maximum Then
                     progresso = 0
@@ -378,7 +381,7 @@ erroracapo:
                 rrcd0.MoveFirst()
                 ImportaParziale.ProgressBar1.Value = progresso
             End If
-            While rrcd0.EOF = False
+            While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd0.EOF = False
 
                 sSql = "select * from "
                 sSql = sSql & vbCrLf & " progettitermine"
@@ -399,6 +402,7 @@ erroracapo:
                 rrcd1("Rendiconto").Value = rrcd0("Rendiconto").Value
                 rrcd1("IdProgettoPrincipale").Value = rrcd0("IdProgettoPrincipale").Value
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
                 If progresso + monitor > ImportaParziale.ProgressBar1.Maximum Then
                     progresso = 0

@@ -104,7 +104,7 @@ Partial Module ImportaInHq1
             ImportaParziale.ProgressBar1.Value = ProgressBar1Value
         End If
 
-        Do While Not rrcd0.EOF
+        Do While rrcd0.State = ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
 
             sSql = "select * from "
             sSql = sSql & vbCrLf & " stati"
@@ -136,6 +136,7 @@ Partial Module ImportaInHq1
                 rrcd1.Fields("Area").Value = rrcd0.Fields("Area").Value
             End If
             rrcd1.Update()
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
             rrcd1.Close()
 
             ' Rounding can push the sum past Maximum, and a ProgressBar rejects a Value above
@@ -308,7 +309,7 @@ ErrorHandler:
             ImportaParziale.ProgressBar1.Value = ProgressBar1Value
         End If
 
-        Do While Not rrcd0.EOF
+        Do While rrcd0.State = ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
 
 
             sSql = "select * from "
@@ -326,6 +327,7 @@ ErrorHandler:
             rrcd1.Fields("idsedelocale").Value = rrcd0.Fields("idsedelocale").Value
 
             rrcd1.Update()
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
             rrcd1.Close()
             If ProgressBar1Value + passo > ImportaParziale.ProgressBar1.Maximum Then
                 ProgressBar1Value = 0
@@ -447,7 +449,7 @@ ErrorHandler:
         End If
 
 
-        Do While Not rrcd0.EOF
+        Do While rrcd0.State = ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
 
             sSql = "select * from "
             sSql = sSql & vbCrLf & " tipocontributo"
@@ -465,6 +467,7 @@ ErrorHandler:
             rrcd1.Fields("idsedelocale").Value = rrcd0.Fields("idsedelocale").Value
 
             rrcd1.Update()
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
             rrcd1.Close()
             If ProgressBar1Value + passo > ImportaParziale.ProgressBar1.Maximum Then
                 ProgressBar1Value = 0

@@ -50,7 +50,7 @@ Partial Module ImportaInHq1
                 arrInd(0) = Id_sede
             End If
             If Not .EOF Then .MoveNext()
-            Do While Not .EOF
+            Do While .State = ObjectStateEnum.adStateOpen AndAlso Not .EOF
                 NumInd = NumInd + 1
                 ReDim Preserve arrInd(NumInd)
                 arrInd(NumInd) = .Fields("idsedelocale").Value
@@ -288,7 +288,7 @@ Partial Module ImportaInHq1
                 rrcd0.MoveFirst()
                 ImportaParziale.ProgressBar1.Value = PCent
             End If
-            Do While Not rrcd0.EOF
+            Do While rrcd0.State = ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
                 sSql = "select * from "
                 sSql = sSql & vbCrLf & " transfershq"
                 sSql = sSql & vbCrLf & " where "
@@ -332,6 +332,7 @@ Partial Module ImportaInHq1
                 rrcd1.Fields("IdDestinazione").Value = rrcd0.Fields("IdDestinazione").Value
                 rrcd1.Fields("idorigine").Value = rrcd0.Fields("idorigine").Value
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
                 ' Wrapping back to 0 keeps Value within Maximum, because a ProgressBar rejects a
                 ' Value above its Maximum. Rounding of the fractional step can otherwise push the

@@ -85,6 +85,7 @@ Partial Module ImportaInHq1
             End If
 
             rrcd1.Update()
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
             rrcd1.Close()
 
             ' Fractional steps can push the sum past Maximum. Restarting at zero keeps Value
@@ -225,7 +226,7 @@ errori:
                 rrcd0.MoveFirst()
                 ImportaParziale.ProgressBar1.Value = Counter
             End If
-            Do While Not rrcd0.EOF
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
                 sSql = "select * from "
                 sSql = sSql & vbCrLf & " valuteLoco"
                 sSql = sSql & vbCrLf & " where "
