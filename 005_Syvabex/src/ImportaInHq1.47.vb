@@ -494,9 +494,20 @@ Errore:
 
         Exit Sub
 Errore:
+        ' The message is shown, open recordsets and the synchro connection are closed and the
+        ' method returns, so the AggiornaSynchro entry is not written after a failure.
         MsgBox(Err.Description)
-        Resume Next
+        ChiudiRecordsetImportHq1()
+        Exit Sub
     End Sub
 
+    Private Sub ChiudiRecordsetImportHq1()
+        If (rrcd1.State And ADODB.ObjectStateEnum.adStateOpen) <> 0 Then
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        If (rrcd0.State And ADODB.ObjectStateEnum.adStateOpen) <> 0 Then rrcd0.Close()
+        If (CnS.State And ADODB.ObjectStateEnum.adStateOpen) <> 0 Then CnS.Close()
+    End Sub
 
 End Module

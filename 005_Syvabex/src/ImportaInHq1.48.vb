@@ -103,7 +103,8 @@ Partial Module ImportaInHq1
         Exit Sub
 VediErrore:
         MsgBox(Err.Description)
-        Resume Next
+        ChiudiRecordsetImportHq1()
+        Exit Sub
     End Sub
 
 

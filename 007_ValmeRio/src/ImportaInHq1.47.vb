@@ -9,8 +9,8 @@ Partial Module ImportaInHq1
     Public Sub Import_ProgettiTermineHq(ByRef DbOut As String, ByRef DbSource As String)
         Dim ValoreProgressBar As Double
         Dim IncProgressBar As Double
-        ' On any error, its message is shown and Resume Next continues with the following
-        ' statement. Later steps and the AggiornaSynchro entry therefore still run after a
+        ' On any error, its message is shown, open recordsets and the synchro connection are
+        ' closed and the method returns, so the AggiornaSynchro entry is not written after a
         ' failure.
         On Error GoTo errori
         Err.Clear()
@@ -108,7 +108,8 @@ Partial Module ImportaInHq1
         Exit Sub
 errori:
         MsgBox(Err.Description)
-        Resume Next
+        ChiudiRecordsetImportHq1()
+        Exit Sub
 
     End Sub
     ''' <summary>
@@ -207,7 +208,8 @@ errori:
         Exit Sub
 errori:
         MsgBox(Err.Description)
-        Resume Next
+        ChiudiRecordsetImportHq1()
+        Exit Sub
 
     End Sub
     ''' <summary>
@@ -406,7 +408,17 @@ errori:
         Exit Sub
 errori:
         MsgBox(Err.Description)
-        Resume Next
+        ChiudiRecordsetImportHq1()
+        Exit Sub
 
+    End Sub
+
+    Private Sub ChiudiRecordsetImportHq1()
+        If (rrcd1.State And ObjectStateEnum.adStateOpen) <> 0 Then
+            If rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        If (rrcd0.State And ObjectStateEnum.adStateOpen) <> 0 Then rrcd0.Close()
+        If (CnS.State And ObjectStateEnum.adStateOpen) <> 0 Then CnS.Close()
     End Sub
 End Module
