@@ -94,9 +94,10 @@ errori:
             sSql = "select * from "
             sSql = sSql & vbCrLf & " AreeGeograficheSede"
             sSql = sSql & vbCrLf & " where "
-            ' The match is on IdAreaGeo alone. When several rows share an area, the first row
-            ' returned receives this source row's IdSede and DataInvio.
+            ' The match is on the IdAreaGeo and IdSede pair, so each source row updates only its
+            ' own pair.
             sSql = sSql & vbCrLf & " IdAreaGeo = " & rrcd0!IdAreaGeo
+            sSql = sSql & vbCrLf & " and IdSede = " & rrcd0!idsede
             rrcd1.Open(sSql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If rrcd1.EOF Then
                 rrcd1.AddNew()
@@ -352,7 +353,7 @@ errori:
             sSql = sSql & vbCrLf & " idsedelocale > 1 "
         End If
         If Is_Coordinamento And Id_SedeGlobale <> Id_sede Then
-            sSql = sSql & vbCrLf & " where idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
+            sSql = sSql & vbCrLf & If(Id_SedeGlobale = 1, " and", " where") & " idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
         End If
         rrcd0.Open(sSql, CnS, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If Not rrcd0.EOF Then
