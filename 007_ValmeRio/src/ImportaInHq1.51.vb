@@ -25,12 +25,13 @@ Partial Module ImportaInHq1
         ' it imports for its own site, no filter is added.
         If Is_Coordinamento And Id_sede = Id_SedeGlobale Then
 
-        ElseIf Is_Coordinamento And Id_sede <> Id_SedeGlobale Then
+        ElseIf Is_Coordinamento And Id_sede <> Id_SedeGlobale And Id_SedeGlobale <> 1 Then
             sSql = sSql & vbCrLf & " where "
             sSql = sSql & vbCrLf & " idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
         End If
 
         rrcd0.Open(sSql, CnS, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+        If rrcd0.State = ADODB.ObjectStateEnum.adStateClosed Then CnS.Close() : Exit Sub
         If Not rrcd0.EOF Then
             ImportaParziale.Comunica.Text = "valute"
             ImportaParziale.Refresh()
@@ -212,7 +213,7 @@ errori:
                 sSql = sSql & vbCrLf & " idsedelocale > 1"
 
             End If
-            If Is_Coordinamento And Id_SedeGlobale <> Id_sede Then
+            If Is_Coordinamento And Id_SedeGlobale <> Id_sede And Id_SedeGlobale <> 1 Then
                 sSql = sSql & vbCrLf & " where idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
             End If
             rrcd0.Open(sSql, CnS, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
