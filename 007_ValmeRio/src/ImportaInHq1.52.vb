@@ -128,7 +128,7 @@ ERR_IMPORT:
         Do While Data2004 < Id_DataEsercizio
 
             sSql = "DELETE FROM  [" & DbOut & "].[dbo].[Partitadoppia] "
-            sSql = sSql & vbNewLine & "WHERE (Datatransazione between " & StringaData(Data2004) & " and " & StringaData(Data2004) & ")"
+            sSql = sSql & vbNewLine & "WHERE (Datatransazione between " & StringaData(Data2004) & " and " & StringaData(DataApri) & ")"
 
 
             ' Only target entries whose IdSede and NumeroTransazione pair is absent from the
