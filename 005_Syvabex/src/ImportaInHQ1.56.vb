@@ -30,8 +30,8 @@ Partial Module ImportaInHq1
         Err.Clear()
 
         Ssql = ""
-        ' Each UPDATE has no WHERE of its own, so every target row takes the value from the source
-        ' row with the same ID. The subquery must find at most one source row per ID, or SQL
+        ' Each UPDATE touches only the target rows whose ID the source also holds, and each takes
+        ' the value from the source row with the same ID. The subquery must find at most one source row per ID, or SQL
         ' Server rejects the whole statement. All four statements go in one string and are sent by
         ' a single CreaEseguiSpImport call.
         Ssql = Ssql & vbNewLine & "Update [" & DbOut & "].[dbo].[tabellacontiutili] SET "
@@ -40,6 +40,7 @@ Partial Module ImportaInHq1
         Ssql = Ssql & vbNewLine & " [" & DbSource & "].[dbo].[tabellacontiutili] "
         Ssql = Ssql & " where " & StringaFiltro1Synchro(DbOut, DbSource, "tabellacontiutili", "tabellacontiutili", "ID")
         Ssql = Ssql & vbNewLine & ")"
+        Ssql = Ssql & vbNewLine & " where exists (Select ID FROM [" & DbSource & "].[dbo].[tabellacontiutili] where " & StringaFiltro1Synchro(DbOut, DbSource, "tabellacontiutili", "tabellacontiutili", "ID") & ")"
 
         Ssql = Ssql & vbNewLine & "Update [" & DbOut & "].[dbo].[tabellacontiutili] SET "
 
@@ -47,6 +48,7 @@ Partial Module ImportaInHq1
         Ssql = Ssql & vbNewLine & " [" & DbSource & "].[dbo].[tabellacontiutili] "
         Ssql = Ssql & " where " & StringaFiltro1Synchro(DbOut, DbSource, "tabellacontiutili", "tabellacontiutili", "ID")
         Ssql = Ssql & vbNewLine & ")"
+        Ssql = Ssql & vbNewLine & " where exists (Select ID FROM [" & DbSource & "].[dbo].[tabellacontiutili] where " & StringaFiltro1Synchro(DbOut, DbSource, "tabellacontiutili", "tabellacontiutili", "ID") & ")"
 
         Ssql = Ssql & vbNewLine & "Update [" & DbOut & "].[dbo].[tabellacontiutili] SET "
 
@@ -54,6 +56,7 @@ Partial Module ImportaInHq1
         Ssql = Ssql & vbNewLine & " [" & DbSource & "].[dbo].[tabellacontiutili] "
         Ssql = Ssql & " where " & StringaFiltro1Synchro(DbOut, DbSource, "tabellacontiutili", "tabellacontiutili", "ID")
         Ssql = Ssql & vbNewLine & ")"
+        Ssql = Ssql & vbNewLine & " where exists (Select ID FROM [" & DbSource & "].[dbo].[tabellacontiutili] where " & StringaFiltro1Synchro(DbOut, DbSource, "tabellacontiutili", "tabellacontiutili", "ID") & ")"
 
         Ssql = Ssql & vbNewLine & "Update [" & DbOut & "].[dbo].[tabellacontiutili] SET "
 
@@ -61,6 +64,7 @@ Partial Module ImportaInHq1
         Ssql = Ssql & vbNewLine & " [" & DbSource & "].[dbo].[tabellacontiutili] "
         Ssql = Ssql & " where " & StringaFiltro1Synchro(DbOut, DbSource, "tabellacontiutili", "tabellacontiutili", "ID")
         Ssql = Ssql & vbNewLine & ")"
+        Ssql = Ssql & vbNewLine & " where exists (Select ID FROM [" & DbSource & "].[dbo].[tabellacontiutili] where " & StringaFiltro1Synchro(DbOut, DbSource, "tabellacontiutili", "tabellacontiutili", "ID") & ")"
 
         CreaEseguiSpImport(Ssql)
         Exit Sub
@@ -89,6 +93,7 @@ Errore_Import:
         Ssql = Ssql & vbNewLine & " [" & DbSource & "].[dbo].[TabellaContiUtiliContributi] "
         Ssql = Ssql & " where " & StringaFiltro1Synchro(DbOut, DbSource, "TabellaContiUtiliContributi", "TabellaContiUtiliContributi", "ID")
         Ssql = Ssql & vbNewLine & ")"
+        Ssql = Ssql & vbNewLine & " where exists (Select ID FROM [" & DbSource & "].[dbo].[TabellaContiUtiliContributi] where " & StringaFiltro1Synchro(DbOut, DbSource, "TabellaContiUtiliContributi", "TabellaContiUtiliContributi", "ID") & ")"
 
         Ssql = Ssql & vbNewLine & "Update [" & DbOut & "].[dbo].[TabellaContiUtiliContributi] SET "
 
@@ -96,6 +101,7 @@ Errore_Import:
         Ssql = Ssql & vbNewLine & " [" & DbSource & "].[dbo].[TabellaContiUtiliContributi] "
         Ssql = Ssql & " where " & StringaFiltro1Synchro(DbOut, DbSource, "TabellaContiUtiliContributi", "TabellaContiUtiliContributi", "ID")
         Ssql = Ssql & vbNewLine & ")"
+        Ssql = Ssql & vbNewLine & " where exists (Select ID FROM [" & DbSource & "].[dbo].[TabellaContiUtiliContributi] where " & StringaFiltro1Synchro(DbOut, DbSource, "TabellaContiUtiliContributi", "TabellaContiUtiliContributi", "ID") & ")"
 
         Ssql = Ssql & vbNewLine & "Update [" & DbOut & "].[dbo].[TabellaContiUtiliContributi] SET "
 
@@ -103,6 +109,7 @@ Errore_Import:
         Ssql = Ssql & vbNewLine & " [" & DbSource & "].[dbo].[TabellaContiUtiliContributi] "
         Ssql = Ssql & " where " & StringaFiltro1Synchro(DbOut, DbSource, "TabellaContiUtiliContributi", "TabellaContiUtiliContributi", "ID")
         Ssql = Ssql & vbNewLine & ")"
+        Ssql = Ssql & vbNewLine & " where exists (Select ID FROM [" & DbSource & "].[dbo].[TabellaContiUtiliContributi] where " & StringaFiltro1Synchro(DbOut, DbSource, "TabellaContiUtiliContributi", "TabellaContiUtiliContributi", "ID") & ")"
 
         Ssql = Ssql & vbNewLine & "Update [" & DbOut & "].[dbo].[TabellaContiUtiliContributi] SET "
 
@@ -110,6 +117,7 @@ Errore_Import:
         Ssql = Ssql & vbNewLine & " [" & DbSource & "].[dbo].[TabellaContiUtiliContributi] "
         Ssql = Ssql & " where " & StringaFiltro1Synchro(DbOut, DbSource, "TabellaContiUtiliContributi", "TabellaContiUtiliContributi", "ID")
         Ssql = Ssql & vbNewLine & ")"
+        Ssql = Ssql & vbNewLine & " where exists (Select ID FROM [" & DbSource & "].[dbo].[TabellaContiUtiliContributi] where " & StringaFiltro1Synchro(DbOut, DbSource, "TabellaContiUtiliContributi", "TabellaContiUtiliContributi", "ID") & ")"
 
         CreaEseguiSpImport(Ssql)
         Exit Sub
@@ -137,6 +145,7 @@ Errore_Import:
         Ssql = Ssql & vbNewLine & " [" & DbSource & "].[dbo].[TabellaContiUtiliTransfersHq] "
         Ssql = Ssql & " where " & StringaFiltro1Synchro(DbOut, DbSource, "TabellaContiUtiliTransfersHq", "TabellaContiUtiliTransfersHq", "ID")
         Ssql = Ssql & vbNewLine & ")"
+        Ssql = Ssql & vbNewLine & " where exists (Select ID FROM [" & DbSource & "].[dbo].[TabellaContiUtiliTransfersHq] where " & StringaFiltro1Synchro(DbOut, DbSource, "TabellaContiUtiliTransfersHq", "TabellaContiUtiliTransfersHq", "ID") & ")"
 
         Ssql = Ssql & vbNewLine & "Update [" & DbOut & "].[dbo].[TabellaContiUtiliTransfersHq] SET "
 
@@ -144,6 +153,7 @@ Errore_Import:
         Ssql = Ssql & vbNewLine & " [" & DbSource & "].[dbo].[TabellaContiUtiliTransfersHq] "
         Ssql = Ssql & " where " & StringaFiltro1Synchro(DbOut, DbSource, "TabellaContiUtiliTransfersHq", "TabellaContiUtiliTransfersHq", "ID")
         Ssql = Ssql & vbNewLine & ")"
+        Ssql = Ssql & vbNewLine & " where exists (Select ID FROM [" & DbSource & "].[dbo].[TabellaContiUtiliTransfersHq] where " & StringaFiltro1Synchro(DbOut, DbSource, "TabellaContiUtiliTransfersHq", "TabellaContiUtiliTransfersHq", "ID") & ")"
 
         Ssql = Ssql & vbNewLine & "Update [" & DbOut & "].[dbo].[TabellaContiUtiliTransfersHq] SET "
 
@@ -151,6 +161,7 @@ Errore_Import:
         Ssql = Ssql & vbNewLine & " [" & DbSource & "].[dbo].[TabellaContiUtiliTransfersHq] "
         Ssql = Ssql & " where " & StringaFiltro1Synchro(DbOut, DbSource, "TabellaContiUtiliTransfersHq", "TabellaContiUtiliTransfersHq", "ID")
         Ssql = Ssql & vbNewLine & ")"
+        Ssql = Ssql & vbNewLine & " where exists (Select ID FROM [" & DbSource & "].[dbo].[TabellaContiUtiliTransfersHq] where " & StringaFiltro1Synchro(DbOut, DbSource, "TabellaContiUtiliTransfersHq", "TabellaContiUtiliTransfersHq", "ID") & ")"
 
         Ssql = Ssql & vbNewLine & "Update [" & DbOut & "].[dbo].[TabellaContiUtiliTransfersHq] SET "
 
@@ -158,6 +169,7 @@ Errore_Import:
         Ssql = Ssql & vbNewLine & " [" & DbSource & "].[dbo].[TabellaContiUtiliTransfersHq] "
         Ssql = Ssql & " where " & StringaFiltro1Synchro(DbOut, DbSource, "TabellaContiUtiliTransfersHq", "TabellaContiUtiliTransfersHq", "ID")
         Ssql = Ssql & vbNewLine & ")"
+        Ssql = Ssql & vbNewLine & " where exists (Select ID FROM [" & DbSource & "].[dbo].[TabellaContiUtiliTransfersHq] where " & StringaFiltro1Synchro(DbOut, DbSource, "TabellaContiUtiliTransfersHq", "TabellaContiUtiliTransfersHq", "ID") & ")"
 
         CreaEseguiSpImport(Ssql)
         Exit Sub
@@ -183,6 +195,7 @@ Errore_Import:
         Ssql = Ssql & vbNewLine & " [" & DbSource & "].[dbo].[TabellaUilityConti] "
         Ssql = Ssql & " where " & StringaFiltro1Synchro(DbOut, DbSource, "TabellaUilityConti", "TabellaUilityConti", "ID")
         Ssql = Ssql & vbNewLine & ")"
+        Ssql = Ssql & vbNewLine & " where exists (Select ID FROM [" & DbSource & "].[dbo].[TabellaUilityConti] where " & StringaFiltro1Synchro(DbOut, DbSource, "TabellaUilityConti", "TabellaUilityConti", "ID") & ")"
 
         Ssql = Ssql & vbNewLine & "Update [" & DbOut & "].[dbo].[TabellaUilityConti] SET "
 
@@ -190,6 +203,7 @@ Errore_Import:
         Ssql = Ssql & vbNewLine & " [" & DbSource & "].[dbo].[TabellaUilityConti] "
         Ssql = Ssql & " where " & StringaFiltro1Synchro(DbOut, DbSource, "TabellaUilityConti", "TabellaUilityConti", "ID")
         Ssql = Ssql & vbNewLine & ")"
+        Ssql = Ssql & vbNewLine & " where exists (Select ID FROM [" & DbSource & "].[dbo].[TabellaUilityConti] where " & StringaFiltro1Synchro(DbOut, DbSource, "TabellaUilityConti", "TabellaUilityConti", "ID") & ")"
 
         CreaEseguiSpImport(Ssql)
         Exit Sub

@@ -346,6 +346,10 @@ L0:
             End If
 
             CreaEseguiSpImport(Ssql)
+            ' CreaEseguiSpImport shows a failure and saves the command itself, and only errorImp
+            ' tells of it. A branch whose rows could not be staged keeps its entries: its deletes
+            ' are skipped.
+            If errorImp Then GoTo Avanti
 
             Ssql = Ssql & vbCrLf & " dataTransazione  > " & StringaData(c_Data)
 

@@ -94,7 +94,13 @@ Partial Module ImportaInHq1
         sSql = sSql & vbCrLf & " , EtsLocked Bit Not NULL Default (0)"
 
         sSql = sSql & vbCrLf & " )"
+        Err.Clear()
         cn.Execute(sSql)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            SalvaInTxtComando(sSql)
+            Exit Sub
+        End If
 
         ' The bounds are inclusive, so arrInd must hold NumInd + 1 office ids, from index 0 to
         ' NumInd.
@@ -285,6 +291,10 @@ Partial Module ImportaInHq1
                 End If
             End If
             CreaEseguiSpImport(sSql)
+            ' CreaEseguiSpImport shows a failure and saves the command itself, and only errorImp
+            ' tells of it. An office whose rows could not be staged keeps its entries: its deletes
+            ' are skipped.
+            If errorImp Then Continue For
             ' The flag is forced True for every office, so a value set by a caller is overwritten
             ' and the month-by-month deletes below always run.
             Sostituisci = True
@@ -413,32 +423,36 @@ L1:
         sSql = ""
         ' A coordinating office only refreshes the table when the global office is its own office.
         If Id_SedeGlobale = 1 Or (Is_Coordinamento And Not Id_SedeGlobale = Id_sede) Then Exit Sub
-        ' The UPDATE has no WHERE clause, so every target row is rewritten. A target row with no
-        ' matching source ID gets NULL in that column. If two source rows share an ID, the
+        ' Each UPDATE only rewrites target rows whose ID exists in the source. If two source rows
+        ' share an ID, the
         ' subquery returns more than one value and the statement fails.
         sSql = sSql & vbCrLf & "Update [" & DbOut & "].[dbo].[tabellacontiutili] SET "
         sSql = sSql & vbCrLf & "Description = (Select Description FROM "
         sSql = sSql & vbCrLf & " [" & DbSource & "].[dbo].[tabellacontiutili] "
         sSql = sSql & " where " & StringaFiltro1Synchro(DbOut, DbSource, "tabellacontiutili", "tabellacontiutili", "ID")
         sSql = sSql & vbCrLf & ")"
+        sSql = sSql & vbCrLf & " where exists (Select ID FROM [" & DbSource & "].[dbo].[tabellacontiutili] where " & StringaFiltro1Synchro(DbOut, DbSource, "tabellacontiutili", "tabellacontiutili", "ID") & ")"
 
         sSql = sSql & vbCrLf & "Update [" & DbOut & "].[dbo].[tabellacontiutili] SET "
         sSql = sSql & vbCrLf & "IDConto = (Select IDConto FROM "
         sSql = sSql & vbCrLf & " [" & DbSource & "].[dbo].[tabellacontiutili] "
         sSql = sSql & " where " & StringaFiltro1Synchro(DbOut, DbSource, "tabellacontiutili", "tabellacontiutili", "ID")
         sSql = sSql & vbCrLf & ")"
+        sSql = sSql & vbCrLf & " where exists (Select ID FROM [" & DbSource & "].[dbo].[tabellacontiutili] where " & StringaFiltro1Synchro(DbOut, DbSource, "tabellacontiutili", "tabellacontiutili", "ID") & ")"
 
         sSql = sSql & vbCrLf & "Update [" & DbOut & "].[dbo].[tabellacontiutili] SET "
         sSql = sSql & vbCrLf & "IdProgetto = (Select IdProgetto FROM "
         sSql = sSql & vbCrLf & " [" & DbSource & "].[dbo].[tabellacontiutili] "
         sSql = sSql & " where " & StringaFiltro1Synchro(DbOut, DbSource, "tabellacontiutili", "tabellacontiutili", "ID")
         sSql = sSql & vbCrLf & ")"
+        sSql = sSql & vbCrLf & " where exists (Select ID FROM [" & DbSource & "].[dbo].[tabellacontiutili] where " & StringaFiltro1Synchro(DbOut, DbSource, "tabellacontiutili", "tabellacontiutili", "ID") & ")"
 
         sSql = sSql & vbCrLf & "Update [" & DbOut & "].[dbo].[tabellacontiutili] SET "
         sSql = sSql & vbCrLf & "IDConto1 = (Select IDConto1 FROM "
         sSql = sSql & vbCrLf & " [" & DbSource & "].[dbo].[tabellacontiutili] "
         sSql = sSql & " where " & StringaFiltro1Synchro(DbOut, DbSource, "tabellacontiutili", "tabellacontiutili", "ID")
         sSql = sSql & vbCrLf & ")"
+        sSql = sSql & vbCrLf & " where exists (Select ID FROM [" & DbSource & "].[dbo].[tabellacontiutili] where " & StringaFiltro1Synchro(DbOut, DbSource, "tabellacontiutili", "tabellacontiutili", "ID") & ")"
 
         ' All four UPDATE statements go out as one batch in a single call.
         CreaEseguiSpImport(sSql)

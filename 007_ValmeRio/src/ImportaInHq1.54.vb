@@ -1,8 +1,8 @@
 Partial Module ImportaInHq1
 
     ''' <summary>
-    ''' Rewrites four columns of every TabellaContiUtiliContributi row in DbOut with the values from
-    ''' the matching DbSource row. Rows are not added or removed.
+    ''' Rewrites four columns of each TabellaContiUtiliContributi row in DbOut that DbSource also
+    ''' holds with the values from the matching DbSource row. Rows are not added or removed.
     ''' </summary>
     Public Sub Update_TabellaContiUtiliContributi(ByRef DbOut As String,
                                        ByRef DbSource As String, Optional ByRef C_Sede As Double = 0)
@@ -27,15 +27,15 @@ Partial Module ImportaInHq1
         ' Id_SedeGlobale differs from Id_sede.
         If Id_SedeGlobale = 1 Or (Is_Coordinamento And Id_SedeGlobale <> Id_sede) Then Exit Sub
 
-        ' The outer UPDATE has no WHERE clause, so it touches every row in DbOut. Which source row
-        ' each target row reads is decided only by the filter text from StringaFiltro1Synchro. If
-        ' the subquery finds no row, SQL Server writes NULL. If it finds more than one, SQL Server
-        ' raises an error.
+        ' Each UPDATE touches only the DbOut rows whose ID DbSource also holds, so a row of DbOut's
+        ' own keeps its values. Which source row each target row reads is decided by the filter text
+        ' from StringaFiltro1Synchro. If it finds more than one, SQL Server raises an error.
         sSql &= vbCrLf & "Update [" & DbOut & "].[dbo].[TabellaContiUtiliContributi] SET "
         sSql &= vbCrLf & "IDConto = (Select IDConto FROM "
         sSql &= vbCrLf & " [" & DbSource & "].[dbo].[TabellaContiUtiliContributi] " &
          " where " & StringaFiltro1Synchro(DbOut, DbSource, "TabellaContiUtiliContributi", "TabellaContiUtiliContributi", "ID")
         sSql &= vbCrLf & ")"
+        sSql &= vbCrLf & " where exists (Select ID FROM [" & DbSource & "].[dbo].[TabellaContiUtiliContributi] where " & StringaFiltro1Synchro(DbOut, DbSource, "TabellaContiUtiliContributi", "TabellaContiUtiliContributi", "ID") & ")"
 
         ' Each column gets its own UPDATE, and all four run as a single batch through one
         ' CreaEseguiSpImport call. Each statement reads only DbSource, so their order does not
@@ -45,18 +45,21 @@ Partial Module ImportaInHq1
         sSql &= vbCrLf & " [" & DbSource & "].[dbo].[TabellaContiUtiliContributi] " &
          " where " & StringaFiltro1Synchro(DbOut, DbSource, "TabellaContiUtiliContributi", "TabellaContiUtiliContributi", "ID")
         sSql &= vbCrLf & ")"
+        sSql &= vbCrLf & " where exists (Select ID FROM [" & DbSource & "].[dbo].[TabellaContiUtiliContributi] where " & StringaFiltro1Synchro(DbOut, DbSource, "TabellaContiUtiliContributi", "TabellaContiUtiliContributi", "ID") & ")"
 
         sSql &= vbCrLf & "Update [" & DbOut & "].[dbo].[TabellaContiUtiliContributi] SET "
         sSql &= vbCrLf & "Description = (Select Description FROM "
         sSql &= vbCrLf & " [" & DbSource & "].[dbo].[TabellaContiUtiliContributi] " &
          " where " & StringaFiltro1Synchro(DbOut, DbSource, "TabellaContiUtiliContributi", "TabellaContiUtiliContributi", "ID")
         sSql &= vbCrLf & ")"
+        sSql &= vbCrLf & " where exists (Select ID FROM [" & DbSource & "].[dbo].[TabellaContiUtiliContributi] where " & StringaFiltro1Synchro(DbOut, DbSource, "TabellaContiUtiliContributi", "TabellaContiUtiliContributi", "ID") & ")"
 
         sSql &= vbCrLf & "Update [" & DbOut & "].[dbo].[TabellaContiUtiliContributi] SET "
         sSql &= vbCrLf & "IDConto1 = (Select IDConto1 FROM "
         sSql &= vbCrLf & " [" & DbSource & "].[dbo].[TabellaContiUtiliContributi] " &
          " where " & StringaFiltro1Synchro(DbOut, DbSource, "TabellaContiUtiliContributi", "TabellaContiUtiliContributi", "ID")
         sSql &= vbCrLf & ")"
+        sSql &= vbCrLf & " where exists (Select ID FROM [" & DbSource & "].[dbo].[TabellaContiUtiliContributi] where " & StringaFiltro1Synchro(DbOut, DbSource, "TabellaContiUtiliContributi", "TabellaContiUtiliContributi", "ID") & ")"
 
         ' An error here sends control to L0. Resume Next then returns to Exit Sub.
         CreaEseguiSpImport(sSql)
@@ -89,24 +92,28 @@ L0:
         sSql &= vbCrLf & " [" & DbSource & "].[dbo].[TabellaContiUtiliTransfersHq] " &
          " where " & StringaFiltro1Synchro(DbOut, DbSource, "TabellaContiUtiliTransfersHq", "TabellaContiUtiliTransfersHq", "ID")
         sSql &= vbCrLf & ")"
+        sSql &= vbCrLf & " where exists (Select ID FROM [" & DbSource & "].[dbo].[TabellaContiUtiliTransfersHq] where " & StringaFiltro1Synchro(DbOut, DbSource, "TabellaContiUtiliTransfersHq", "TabellaContiUtiliTransfersHq", "ID") & ")"
 
         sSql &= vbCrLf & "Update [" & DbOut & "].[dbo].[TabellaContiUtiliTransfersHq] SET "
         sSql &= vbCrLf & "IdProgetto = (Select IdProgetto FROM "
         sSql &= vbCrLf & " [" & DbSource & "].[dbo].[TabellaContiUtiliTransfersHq] " &
          " where " & StringaFiltro1Synchro(DbOut, DbSource, "TabellaContiUtiliTransfersHq", "TabellaContiUtiliTransfersHq", "ID")
         sSql &= vbCrLf & ")"
+        sSql &= vbCrLf & " where exists (Select ID FROM [" & DbSource & "].[dbo].[TabellaContiUtiliTransfersHq] where " & StringaFiltro1Synchro(DbOut, DbSource, "TabellaContiUtiliTransfersHq", "TabellaContiUtiliTransfersHq", "ID") & ")"
 
         sSql &= vbCrLf & "Update [" & DbOut & "].[dbo].[TabellaContiUtiliTransfersHq] SET "
         sSql &= vbCrLf & "Description = (Select Description FROM "
         sSql &= vbCrLf & " [" & DbSource & "].[dbo].[TabellaContiUtiliTransfersHq] " &
          " where " & StringaFiltro1Synchro(DbOut, DbSource, "TabellaContiUtiliTransfersHq", "TabellaContiUtiliTransfersHq", "ID")
         sSql &= vbCrLf & ")"
+        sSql &= vbCrLf & " where exists (Select ID FROM [" & DbSource & "].[dbo].[TabellaContiUtiliTransfersHq] where " & StringaFiltro1Synchro(DbOut, DbSource, "TabellaContiUtiliTransfersHq", "TabellaContiUtiliTransfersHq", "ID") & ")"
 
         sSql &= vbCrLf & "Update [" & DbOut & "].[dbo].[TabellaContiUtiliTransfersHq] SET "
         sSql &= vbCrLf & "IDConto1 = (Select IDConto1 FROM "
         sSql &= vbCrLf & " [" & DbSource & "].[dbo].[TabellaContiUtiliTransfersHq] " &
          " where " & StringaFiltro1Synchro(DbOut, DbSource, "TabellaContiUtiliTransfersHq", "TabellaContiUtiliTransfersHq", "ID")
         sSql &= vbCrLf & ")"
+        sSql &= vbCrLf & " where exists (Select ID FROM [" & DbSource & "].[dbo].[TabellaContiUtiliTransfersHq] where " & StringaFiltro1Synchro(DbOut, DbSource, "TabellaContiUtiliTransfersHq", "TabellaContiUtiliTransfersHq", "ID") & ")"
 
         CreaEseguiSpImport(sSql)
         Exit Sub
@@ -116,7 +123,7 @@ L0:
     End Sub
 
     ''' <summary>
-    ''' Refreshes Lunghezza and Descrizione of every TabellaUilityConti row from DbSource, using the
+    ''' Refreshes Lunghezza and Descrizione of each TabellaUilityConti row DbSource holds, using the
     ''' same filter and guard as the other Update routines.
     ''' </summary>
     Public Sub Update_TabellaUilityConti(ByRef DbOut As String,
@@ -136,12 +143,14 @@ L0:
         sSql &= vbCrLf & " [" & DbSource & "].[dbo].[TabellaUilityConti] " &
          " where " & StringaFiltro1Synchro(DbOut, DbSource, "TabellaUilityConti", "TabellaUilityConti", "ID")
         sSql &= vbCrLf & ")"
+        sSql &= vbCrLf & " where exists (Select ID FROM [" & DbSource & "].[dbo].[TabellaUilityConti] where " & StringaFiltro1Synchro(DbOut, DbSource, "TabellaUilityConti", "TabellaUilityConti", "ID") & ")"
 
         sSql &= vbCrLf & "Update [" & DbOut & "].[dbo].[TabellaUilityConti] SET "
         sSql &= vbCrLf & "Descrizione = (Select Descrizione FROM "
         sSql &= vbCrLf & " [" & DbSource & "].[dbo].[TabellaUilityConti] " &
          " where " & StringaFiltro1Synchro(DbOut, DbSource, "TabellaUilityConti", "TabellaUilityConti", "ID")
         sSql &= vbCrLf & ")"
+        sSql &= vbCrLf & " where exists (Select ID FROM [" & DbSource & "].[dbo].[TabellaUilityConti] where " & StringaFiltro1Synchro(DbOut, DbSource, "TabellaUilityConti", "TabellaUilityConti", "ID") & ")"
 
         CreaEseguiSpImport(sSql)
         Exit Sub
