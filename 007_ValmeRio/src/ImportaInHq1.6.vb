@@ -99,7 +99,7 @@ Partial Module ImportaInHq1
         End If
 
         If Is_Coordinamento Then
-            If Id_SedeGlobale <> Id_sede Then
+            If Id_SedeGlobale <> Id_sede AndAlso Id_SedeGlobale <> 1 Then
                 sSql = sSql & vbCrLf & " where idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
             End If
         End If
@@ -261,7 +261,7 @@ errori:
             End If
 
             If Is_Coordinamento Then
-                If Id_SedeGlobale <> Id_sede Then
+                If Id_SedeGlobale <> Id_sede AndAlso Id_SedeGlobale <> 1 Then
                     sSql = sSql & vbCrLf & " where idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
                 End If
             End If
@@ -286,7 +286,7 @@ errori:
                 sSql = sSql & vbCrLf & " where "
 
                 ' Quotes in TipoConto are doubled so the value stays inside the string literal.
-                sSql = sSql & vbCrLf & " TipoConto like '" & Replace(rrcd0.Fields("tipoconto").Value & "", "'", "''") & "'"
+                sSql = sSql & vbCrLf & " TipoConto = '" & Replace(rrcd0.Fields("tipoconto").Value & "", "'", "''") & "'"
 
 
                 rrcd1.Open(sSql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
