@@ -187,7 +187,7 @@ errori:
             sSql = sSql & vbCrLf & " idsedelocale > 1"
         End If
         If Is_Coordinamento = True And Id_SedeGlobale <> Id_sede Then
-            sSql = sSql & vbCrLf & " where idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
+            sSql = sSql & vbCrLf & If(Id_SedeGlobale = 1, " and", " where") & " idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
         End If
         rrcd0.Open(sSql, CnS, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If Not rrcd0.EOF Then
