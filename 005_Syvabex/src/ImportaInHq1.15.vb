@@ -177,7 +177,7 @@ Partial Module ImportaInHq1
 
             End If
 
-            Do While Not rrcd0.EOF
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
                 Ssql = "select * from "
                 Ssql = Ssql & vbCrLf + " bustedettaglio"
                 Ssql = Ssql & vbCrLf + " where idsedelocale=" & C_Sede
@@ -388,7 +388,7 @@ MyEr:
 
         End If
 
-        Do While Not rrcd0.EOF
+        Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
             Ssql = "select * from "
             Ssql = Ssql & vbCrLf + " BustePagaIrpef"
             ' Unlike the detail pass, this lookup matches on idbusta alone, not on the site. A row

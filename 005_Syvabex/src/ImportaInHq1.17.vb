@@ -52,7 +52,7 @@ Partial Module ImportaInHq1
             ' Slot 0 already holds the first row, so it is skipped here. NumInd ends as the number
             ' of offices minus one, which is the upper bound of the For loop.
             If Not .EOF Then .MoveNext()
-            Do While Not .EOF
+            Do While .State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not .EOF
                 NumInd = NumInd + 1
                 ReDim Preserve arrInd(NumInd)
                 arrInd(NumInd) = .Fields("idsedelocale").Value
@@ -429,7 +429,7 @@ Partial Module ImportaInHq1
                         .MoveFirst()
                         ImportaParziale.ProgressBar1.Value = X
                     End If
-                    Do While Not .EOF
+                    Do While .State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not .EOF
 
                         Ssql = "select * from "
                         Ssql = Ssql & vbCrLf & " bustetesta"

@@ -139,7 +139,7 @@ Partial Module ImportaInHq1
                 Count = ImportaParziale.ProgressBar1.Maximum / rrcd0.RecordCount
                 Progress = 0 : rrcd0.MoveFirst() : ImportaParziale.ProgressBar1.Value = Progress
             End If
-            Do While Not rrcd0.EOF
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
                 Ssql = "select * from "
                 Ssql = Ssql & vbCrLf & " BusteTestaPagamento"
                 Ssql = Ssql & vbCrLf & " where "
@@ -327,7 +327,7 @@ errore:
             Count = ImportaParziale.ProgressBar1.Maximum / rrcd0.RecordCount
             Progress = 0 : rrcd0.MoveFirst() : ImportaParziale.ProgressBar1.Value = Progress
         End If
-        Do While Not rrcd0.EOF
+        Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
             Ssql = "select * from "
             Ssql = Ssql & vbCrLf & " CambiDiretti"
             Ssql = Ssql & vbCrLf & " where "

@@ -353,7 +353,7 @@ errori:
         End If
 
         ' When the source has no rows the loop is skipped and the progress bar is left unchanged.
-        Do While Not rrcd0.EOF
+        Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
             Ssql = "select * from "
             Ssql = Ssql & vbCrLf & " cashbalance"
             Ssql = Ssql & vbCrLf & " where "

@@ -74,7 +74,7 @@ Partial Module ImportaInHq1
                 ImportaParziale.ProgressBar1.Value = Progresso
             End If
 
-            Do While Not rrcd0.EOF
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
                 Ssql = "select * from "
                 Ssql = Ssql & vbCrLf & " CespitiConservazione"
                 Ssql = Ssql & vbCrLf & " where "

@@ -193,7 +193,7 @@ Partial Module ImportaInHq1
                 ImportaParziale.ProgressBar1.Value = RdP
             End If
 
-            Do While Not rrcd0.EOF
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
                 Ssql = "select * from "
                 Ssql = Ssql & vbCrLf & " contatti"
                 Ssql = Ssql & vbCrLf & " where "

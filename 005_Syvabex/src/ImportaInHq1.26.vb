@@ -108,7 +108,7 @@ Partial Module ImportaInHq1
 
         End If
         ' If the recordset is empty, the loop is skipped and the progress bar is left untouched.
-        Do While Not rrcd0.EOF
+        Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
 
             Ssql = "select * from "
             Ssql = Ssql & vbCrLf & " contattidaelenco"
@@ -239,7 +239,7 @@ errimport:
             ImportaParziale.ProgressBar1.Value = Percentuale
 
         End If
-        Do While Not rrcd0.EOF
+        Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
 
             Ssql = "select * from "
             Ssql = Ssql & vbCrLf & " ContattiSedi"

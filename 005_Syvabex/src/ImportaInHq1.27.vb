@@ -162,7 +162,7 @@ Partial Module ImportaInHq1
             ImportaParziale.ProgressBar1.Value = avanza
         End If
 
-        Do While Not rrcd0.EOF
+        Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
 
             Ssql = "select * from "
             Ssql = Ssql & vbCrLf & " conti"
@@ -333,7 +333,7 @@ Errore:
                 ImportaParziale.ProgressBar1.Value = avanza
             End If
 
-            Do While Not rrcd0.EOF
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
 
                 Ssql = "select * from "
                 Ssql = Ssql & vbCrLf & " ContiBadge"

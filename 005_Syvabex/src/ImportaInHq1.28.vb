@@ -98,7 +98,7 @@ Partial Module ImportaInHq1
             rrcd0.MoveFirst()
             ImportaParziale.ProgressBar1.Value = num_zz
         End If
-        Do While Not rrcd0.EOF
+        Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
             Ssql = "select * from "
             Ssql = Ssql & vbCrLf & " ContiForfait"
             Ssql = Ssql & vbCrLf & " where "
@@ -281,7 +281,7 @@ errori:
                 rrcd0.MoveFirst()
                 ImportaParziale.ProgressBar1.Value = num_zz
             End If
-            Do While Not rrcd0.EOF
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
                 Ssql = "select * from "
                 Ssql = Ssql & vbCrLf & " ContiOneriStruttura"
                 Ssql = Ssql & vbCrLf & " where "
@@ -392,7 +392,7 @@ errori:
                 rrcd0.MoveFirst()
                 ImportaParziale.ProgressBar1.Value = num_zz
             End If
-            Do While Not rrcd0.EOF
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
                 Ssql = "select * from "
                 Ssql = Ssql & vbCrLf & " ControlloProceduraAcquisti"
                 Ssql = Ssql & vbCrLf & " where "
@@ -418,6 +418,7 @@ errori:
                 rrcd1.Fields("ComodoAutoNumberSede").Value = rrcd0.Fields("ComodoAutoNumberSede").Value
                 rrcd1.Fields("idsedelocale").Value = rrcd0.Fields("idsedelocale").Value
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
 
                 If num_zz + num_rec > ImportaParziale.ProgressBar1.Maximum Then

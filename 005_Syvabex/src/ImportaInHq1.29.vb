@@ -78,7 +78,7 @@ Partial Module ImportaInHq1
                 rrcd0.MoveFirst()
                 ImportaParziale.ProgressBar1.Value = progressive
             End If
-            Do While Not rrcd0.EOF
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
                 Ssql = "select * from "
                 Ssql = Ssql & vbCrLf & " countryrapresentative"
                 Ssql = Ssql & vbCrLf & " where "
@@ -99,6 +99,7 @@ Partial Module ImportaInHq1
                 rrcd1!ComodoAutoNumberSede = rrcd0!ComodoAutoNumberSede
                 rrcd1!idsedelocale = rrcd0!idsedelocale
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
                 ' Rounding can push the running total past Maximum, and a Value above Maximum
                 ' throws, so the bar restarts from zero instead.
@@ -206,7 +207,7 @@ errorHandler:
                 rrcd0.MoveFirst()
                 ImportaParziale.ProgressBar1.Value = progressive
             End If
-            Do While Not rrcd0.EOF
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
                 Ssql = "select * from "
                 Ssql = Ssql & vbCrLf & " datereport"
                 Ssql = Ssql & vbCrLf & " where "
@@ -228,6 +229,7 @@ errorHandler:
                 rrcd1!ComodoAutoNumberSede = rrcd0!ComodoAutoNumberSede
                 rrcd1!idsedelocale = rrcd0!idsedelocale
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
                 If progressive + Step1 > ImportaParziale.ProgressBar1.Maximum Then
                     progressive = 0
@@ -363,7 +365,7 @@ errorHandler:
                 rrcd0.MoveFirst()
                 ImportaParziale.ProgressBar1.Value = progressive
             End If
-            Do While Not rrcd0.EOF
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
                 Ssql = "select * from "
                 Ssql = Ssql & vbCrLf & " descrizione_buste_paga"
                 Ssql = Ssql & vbCrLf & " where "
@@ -378,6 +380,7 @@ errorHandler:
                 rrcd1!Description = rrcd0!Description
 
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
                 If progressive + Step1 > ImportaParziale.ProgressBar1.Maximum Then
                     progressive = 0

@@ -272,7 +272,7 @@ Partial Module ImportaInHq1
             rrcd0.MoveFirst()
             ImportaParziale.ProgressBar1.Value = Perc
         End If
-        Do While Not rrcd0.EOF
+        Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
 
 
             Ssql = "select * from "
@@ -381,6 +381,7 @@ Partial Module ImportaInHq1
 
             ' This commits the AddNew row as well as any lock date change.
             rrcd1.Update()
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
 
             rrcd1.Close()
 
@@ -412,7 +413,7 @@ Partial Module ImportaInHq1
         Dim DataLoad As Date
         Dim DataMinProgetto As Date
         Dim IdProgetto As Double
-        Do While Not rrcd0.EOF
+        Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
 
 
             DataLoad = rrcd0!DateReportLocked

@@ -206,7 +206,7 @@ Partial Module ImportaInHq1
             rrcd0.MoveFirst()
             ImportaParziale.ProgressBar1.Value = p
         End If
-        Do While Not rrcd0.EOF
+        Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
             'completa progetto
             Ssql = "select * from "
             Ssql = Ssql & vbCrLf & " progetti"
@@ -308,6 +308,7 @@ Partial Module ImportaInHq1
                 End If
             End If
             rrcd1.Update()
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
             rrcd1.Close()
             ' The counter restarts at 0 rather than exceed Maximum, since setting
             ' ProgressBar.Value above Maximum throws. Fractional steps can add up past it.
@@ -332,7 +333,7 @@ Partial Module ImportaInHq1
             rrcd0.MoveFirst()
             ImportaParziale.ProgressBar1.Value = p
         End If
-        Do While Not rrcd0.EOF
+        Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
             ' kl always holds the source date of the current record. Ak is set only when the
             ' head-office row has a date; DclNull tells when it had none.
             kl = rrcd0("DateReportLocked").Value

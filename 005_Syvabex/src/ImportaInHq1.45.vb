@@ -301,7 +301,7 @@ Partial Module ImportaInHq1
             ImportaParziale.ProgressBar1.Value = Contatore
         End If
 
-        While rrcd0.EOF = False
+        While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd0.EOF = False
             'controllo se esiste, altrimenti lo aggiungo
             'allineo
             Ssql = "select * from "
@@ -346,6 +346,7 @@ Partial Module ImportaInHq1
             rrcd1.Fields("ContributoONG").Value = rrcd0.Fields("ContributoONG").Value
 
             rrcd1.Update()
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
             rrcd1.Close()
 
             ' Restarts the bar instead of letting Value pass Maximum, which Windows Forms rejects

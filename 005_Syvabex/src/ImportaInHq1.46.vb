@@ -359,7 +359,7 @@ errore:
                 ImportaParziale.ProgressBar1.Value = indice
             End If
 
-            Do While rrcd0.EOF = False
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd0.EOF = False
 
 
                 Ssql = "select * from "
@@ -382,6 +382,7 @@ errore:
 
 
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
 
                 If indice + IncProgress > ImportaParziale.ProgressBar1.Maximum Then

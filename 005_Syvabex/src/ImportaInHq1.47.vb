@@ -102,7 +102,7 @@ Partial Module ImportaInHq1
             End If
             ' If the synchronisation table is empty, the loop body never runs and the bar keeps
             ' its previous state.
-            Do While rrcd0.EOF = False
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd0.EOF = False
                 Ssql = "select * from "
                 Ssql = Ssql & vbCrLf & " ProgettiReports"
                 Ssql = Ssql & vbCrLf & " where "
@@ -131,6 +131,7 @@ Partial Module ImportaInHq1
 
 
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
 
                 ' ProgressBar.Value outside Minimum..Maximum throws. Rounding of Passo can push
@@ -235,7 +236,7 @@ Errore:
 
 
             End If
-            Do While rrcd0.EOF = False
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd0.EOF = False
                 Ssql = "select * from "
                 Ssql = Ssql & vbCrLf & " ProgettiSedi"
                 Ssql = Ssql & vbCrLf & " where "
@@ -253,6 +254,7 @@ Errore:
                 rrcd1!idsede = rrcd0!idsede
 
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
 
                 If (Aq + Passo) > ImportaParziale.ProgressBar1.Maximum Then
@@ -350,7 +352,7 @@ Errore:
 
 
             End If
-            Do While rrcd0.EOF = False
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd0.EOF = False
                 Ssql = "select * from "
                 Ssql = Ssql & vbCrLf & " progettitermine"
                 Ssql = Ssql & vbCrLf & " where "
@@ -373,6 +375,7 @@ Errore:
 
 
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
 
                 If (Aq + Passo) > ImportaParziale.ProgressBar1.Maximum Then

@@ -362,7 +362,7 @@ errori1:
             ImportaParziale.ProgressBar1.Value = k
         End If
 
-        Do While Not rrcd0.EOF
+        Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
             Ssql = "select * from "
             Ssql = Ssql & vbCrLf & " AreaBilProgetti"
             Ssql = Ssql & vbCrLf & " where "
@@ -454,7 +454,7 @@ errori1:
                 ImportaParziale.ProgressBar1.Value = k
             End If
 
-            Do While Not rrcd0.EOF
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
                 Ssql = "select * from "
                 Ssql = Ssql & vbCrLf & " AreeBilanci"
                 Ssql = Ssql & vbCrLf & " where "

@@ -103,7 +103,7 @@ Partial Module ImportaInHq1
                 rrcd0.MoveFirst()
                 ImportaParziale.ProgressBar1.Value = k
             End If
-            While rrcd0.EOF = False
+            While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd0.EOF = False
                 Ssql = "select * from "
                 Ssql = Ssql & vbCrLf & " stati"
                 Ssql = Ssql & vbCrLf & " where "
@@ -126,6 +126,7 @@ Partial Module ImportaInHq1
                 rrcd1.Fields("Area").Value = rrcd0.Fields("Area").Value
 
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
 
 
                 rrcd1.Close()
@@ -407,7 +408,7 @@ errori:
                 rrcd0.MoveFirst()
                 ImportaParziale.ProgressBar1.Value = k
             End If
-            While rrcd0.EOF = False
+            While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd0.EOF = False
                 Ssql = "select * from "
                 Ssql = Ssql & vbCrLf & " tipo_infoamministrative"
                 Ssql = Ssql & vbCrLf & " where "
@@ -422,6 +423,7 @@ errori:
                 rrcd1.Fields("idsedelocale").Value = rrcd0.Fields("idsedelocale").Value
 
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
                 If k + Passo > ImportaParziale.ProgressBar1.Maximum Then
                     k = 0

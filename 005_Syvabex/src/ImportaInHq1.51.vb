@@ -66,7 +66,7 @@ Partial Module ImportaInHq1
                 rrcd0.MoveFirst()
                 ImportaParziale.ProgressBar1.Value = A
             End If
-            Do While rrcd0.EOF = False
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd0.EOF = False
                 Ssql = "select * from "
                 Ssql = Ssql & vbCrLf & " tipocontributo"
                 Ssql = Ssql & vbCrLf & " where "
@@ -81,6 +81,7 @@ Partial Module ImportaInHq1
                 rrcd1!ComodoAutoNumberSede = rrcd0!ComodoAutoNumberSede
                 rrcd1!idsedelocale = rrcd0!idsedelocale
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
                 ' The bar restarts at 0, so Value never goes above Maximum, which the ProgressBar
                 ' rejects.

@@ -39,6 +39,7 @@ Partial Module ImportaInHq1
         End If
 
         rrcd0.Open(Ssql, CnS, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+        If rrcd0.State = ADODB.ObjectStateEnum.adStateClosed Then CnS.Close() : Exit Sub
 
         If Not rrcd0.EOF Then
             ImportaParziale.Comunica.Text = "valute"
@@ -116,6 +117,7 @@ Partial Module ImportaInHq1
             End If
 
             rrcd1.Update()
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
             rrcd1.Close()
 
             ' The progress value wraps to 0 before it can pass Maximum, because the progress bar

@@ -110,7 +110,7 @@ Partial Module ImportaInHq1
 
             End If
 
-            Do Until rrcd0.EOF
+            Do Until rrcd0.State <> ADODB.ObjectStateEnum.adStateOpen OrElse rrcd0.EOF
 
                 Ssql = "select * from "
                 Ssql = Ssql & vbCrLf & " valuteLoco"

@@ -278,7 +278,7 @@ L0:
                 ImportaParziale.ProgressBar1.Value = conta_barre
 
             End If
-            Do While Not rrcd0.EOF
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
 
                 Ssql = "select * from "
                 Ssql = Ssql & vbCrLf & " AreeProgetti"
@@ -382,7 +382,7 @@ L0:
             ImportaParziale.ProgressBar1.Value = conta_barre
 
         End If
-        Do While Not rrcd0.EOF
+        Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
 
             Ssql = "select * from "
             Ssql = Ssql & vbCrLf & " AreeStati"

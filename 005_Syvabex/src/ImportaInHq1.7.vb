@@ -108,7 +108,7 @@ Partial Module ImportaInHq1
             ImportaParziale.ProgressBar1.Value = CInt(Avanzamento)
 
         End If
-        Do While Not rrcd0.EOF
+        Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
             Ssql = "select * from "
             Ssql = Ssql & vbCrLf & " banche"
             Ssql = Ssql & vbCrLf & " where "
@@ -265,7 +265,7 @@ Err_io:
 
 
         End If
-        Do While Not rrcd0.EOF
+        Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
             Ssql = "select * from "
             Ssql = Ssql & vbCrLf & " BancheSedi"
             Ssql = Ssql & vbCrLf & " where "

@@ -202,7 +202,7 @@ errori:
             ImportaParziale.ProgressBar1.Value = ValoreBarra
         End If
 
-        Do Until rrcd0.EOF
+        Do Until rrcd0.State <> ADODB.ObjectStateEnum.adStateOpen OrElse rrcd0.EOF
 
             'CONTROLLO CHE L'ARTICOLO NON SIA PRESENTE
 
@@ -286,7 +286,7 @@ errori:
                 ImportaParziale.ProgressBar1.Value = ValoreBarra
             End If
 
-            Do Until rrcd0.EOF
+            Do Until rrcd0.State <> ADODB.ObjectStateEnum.adStateOpen OrElse rrcd0.EOF
 
                 'CONTROLLO CHE L'ARTICOLO NON SIA PRESENTE
 

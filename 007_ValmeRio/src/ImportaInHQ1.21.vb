@@ -121,7 +121,7 @@ Partial Module ImportaInHq1
             End If
 
             ' If the source is empty the loop is skipped, and K and Avanzamento stay 0.
-            Do While rrcd0.EOF = False
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd0.EOF = False
                 sSql = "select * from "
                 sSql = sSql & vbCrLf & " CondizioniPagamento"
                 sSql = sSql & vbCrLf & " where "
@@ -266,7 +266,7 @@ errorHandler:
             ImportaParziale.ProgressBar1.Value = CInt(K)
         End If
 
-        Do While rrcd0.EOF = False
+        Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd0.EOF = False
             sSql = "select * from "
             sSql = sSql & vbCrLf & " CondizioniPagamentoDecorrenza"
             sSql = sSql & vbCrLf & " where "

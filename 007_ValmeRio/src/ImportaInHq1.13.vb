@@ -202,7 +202,7 @@ Partial Module ImportaInHq1
         End If
 
 
-        Do While Not rrcd0.EOF
+        Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
             sSql = "select * from "
             sSql = sSql & vbCrLf & " bustedettaglio"
             sSql = sSql & vbCrLf & " where comodoautonumbersede=" & rrcd0!ComodoAutoNumberSede

@@ -145,7 +145,7 @@ Partial Module ImportaInHq1
             rrcd0.MoveFirst()
             ImportaParziale.ProgressBar1.Value = ti
         End If
-        Do While rrcd0.EOF = False
+        Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd0.EOF = False
             sSql = "select * from "
             sSql = sSql & vbCrLf & " BustePagaIrpef"
 

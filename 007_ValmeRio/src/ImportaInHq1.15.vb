@@ -51,7 +51,7 @@ Partial Module ImportaInHq1
             rrcd0.MoveNext()
         End If
 
-        Do While Not rrcd0.EOF
+        Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
             ' NumInd ends as the index of the last entry, which is the upper bound of the For
             ' loop.
             NumInd = NumInd + 1
@@ -481,7 +481,7 @@ Partial Module ImportaInHq1
                 ImportaParziale.ProgressBar1.Value = Rapp
             End If
 
-            Do While Not rrcd0.EOF
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
 
                 sSql = "select * from "
                 sSql = sSql & vbCrLf & " bustetesta"

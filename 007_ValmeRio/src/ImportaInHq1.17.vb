@@ -104,7 +104,7 @@ Partial Module ImportaInHq1
         ' Upsert. The lookup uses IdValuta, IdProgetto and inizio. If nothing is found a new row
         ' is added, and either way every field is overwritten, so a changed Fine or Tasso replaces
         ' the stored one.
-        While Not rrcd0.EOF
+        While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
             sSql = "select * from "
 
             sSql = sSql & vbCrLf & " CambiDiretti"
@@ -359,7 +359,7 @@ errori:
             ImportaParziale.ProgressBar1.Value = j
 
         End If
-        While Not rrcd0.EOF
+        While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
             sSql = "select * from "
             sSql = sSql & vbCrLf & " cambistati"
             sSql = sSql & vbCrLf & " where "

@@ -178,7 +178,7 @@ ErrGestione:
             rrcd0.MoveFirst()
             ImportaParziale.ProgressBar1.Value = appoggio
         End If
-        While rrcd0.EOF = False
+        While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd0.EOF = False
             sSql = "select * from "
             sSql = sSql & vbCrLf & " cashbalance"
             sSql = sSql & vbCrLf & " where "

@@ -108,7 +108,7 @@ Partial Module ImportaInHq1
                 ImportaParziale.ProgressBar1.Value = CInt(Avanza)
             End If
 
-            Do Until rrcd0.EOF
+            Do Until rrcd0.State <> ADODB.ObjectStateEnum.adStateOpen OrElse rrcd0.EOF
 
 
                 sSql = "select * from "
@@ -240,7 +240,7 @@ errori:
                 ImportaParziale.ProgressBar1.Value = CInt(Avanza)
             End If
 
-            Do Until rrcd0.EOF
+            Do Until rrcd0.State <> ADODB.ObjectStateEnum.adStateOpen OrElse rrcd0.EOF
 
 
                 sSql = "select * from "

@@ -65,7 +65,7 @@ Partial Module ImportaInHq1
                 rrcd0.MoveFirst()
                 ImportaParziale.ProgressBar1.Value = Avanzamento
             End If
-            Do While Not rrcd0.EOF
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
                 sSql = "select * from "
                 sSql = sSql & vbCrLf & " ContiBadge"
                 sSql = sSql & vbCrLf & " where "
@@ -218,7 +218,7 @@ errd:
             rrcd0.MoveFirst()
             ImportaParziale.ProgressBar1.Value = Avanzamento
         End If
-        Do While Not rrcd0.EOF
+        Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
             sSql = "select * from "
             sSql = sSql & vbCrLf & " ContiForfait"
             sSql = sSql & vbCrLf & " where "
@@ -364,7 +364,7 @@ errd:
                 rrcd0.MoveFirst()
                 ImportaParziale.ProgressBar1.Value = Avanzamento
             End If
-            Do While Not rrcd0.EOF
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
                 sSql = "select * from "
                 sSql = sSql & vbCrLf & " ContiOneriStruttura"
                 sSql = sSql & vbCrLf & " where "

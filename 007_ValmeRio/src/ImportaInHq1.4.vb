@@ -329,7 +329,7 @@ errImp:
         End If
         ' Each source row overwrites IdAreaBil and CoFin of the DbOut row found by Idprogetto, or
         ' is added if none exists.
-        Do While Not rrcd0.EOF
+        Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
             sSql = "select * from "
             sSql = sSql & vbCrLf & " AreaBilProgetti"
             sSql = sSql & vbCrLf & " where "
@@ -413,7 +413,7 @@ errImp:
                 ImportaParziale.ProgressBar1.Value = Avanza
             End If
             ' The row-by-row copy overwrites Descrizione for any IdAreaBil already present.
-            Do While Not rrcd0.EOF
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
                 sSql = "select * from "
                 sSql = sSql & vbCrLf & " AreeBilanci"
                 sSql = sSql & vbCrLf & " where "

@@ -165,7 +165,7 @@ errori:
                 rrcd0.MoveFirst()
                 ImportaParziale.ProgressBar1.Value = Passo
             End If
-            Do While Not rrcd0.EOF
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
                 sSql = "select * from "
                 sSql = sSql & vbCrLf & " AreeProgetti"
                 sSql = sSql & vbCrLf & " where "
@@ -249,7 +249,7 @@ errori:
             rrcd0.MoveFirst()
             ImportaParziale.ProgressBar1.Value = Passo
         End If
-        Do While Not rrcd0.EOF
+        Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
             sSql = "select * from "
             sSql = sSql & vbCrLf & " AreeStati"
             sSql = sSql & vbCrLf & " where "
@@ -366,7 +366,7 @@ errori:
             rrcd0.MoveFirst()
             ImportaParziale.ProgressBar1.Value = Passo
         End If
-        Do While Not rrcd0.EOF
+        Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
             sSql = "select * from "
             sSql = sSql & vbCrLf & " banche"
             sSql = sSql & vbCrLf & " where "

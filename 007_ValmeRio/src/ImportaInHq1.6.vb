@@ -123,7 +123,7 @@ Partial Module ImportaInHq1
             ImportaParziale.ProgressBar1.Value = CInt(f)
         End If
         ' With no rows, the progress bar stays hidden and the loop is skipped.
-        Do Until rrcd0.EOF
+        Do Until rrcd0.State <> ADODB.ObjectStateEnum.adStateOpen OrElse rrcd0.EOF
 
             sSql = "select * from "
 

@@ -82,7 +82,7 @@ Partial Module ImportaInHq1
                 ImportaParziale.ProgressBar1.Value = Passo
             End If
             ' On an empty source the setup above is skipped and this loop never runs.
-            Do While rrcd0.EOF = False
+            Do While rrcd0.State = ObjectStateEnum.adStateOpen AndAlso rrcd0.EOF = False
                 sSql = "select * from "
                 sSql = sSql & vbCrLf & " BudgetPagamenti"
                 sSql = sSql & vbCrLf & " where "
@@ -191,7 +191,7 @@ errori:
                 rrcd0.MoveFirst()
                 ImportaParziale.ProgressBar1.Value = Passo
             End If
-            Do While rrcd0.EOF = False
+            Do While rrcd0.State = ObjectStateEnum.adStateOpen AndAlso rrcd0.EOF = False
                 sSql = "select * from "
                 sSql = sSql & vbCrLf & " BudgetRiepilogo"
                 sSql = sSql & vbCrLf & " where "
