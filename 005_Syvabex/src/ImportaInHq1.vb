@@ -38,9 +38,9 @@ Errore:
         MsgBox(Err.Description)
         errorImp = True
         SalvaInTxtComando(Comando)
-        ' Execution continues after the failing statement, so a failed CREATE still runs the
-        ' procedure call.
-        Resume Next
+        ' The call ends at the first failing statement, so a failed CREATE does not run the
+        ' procedure.
+        Exit Sub
 
     End Sub
 
@@ -69,12 +69,11 @@ Uscita:
 Errore:
         MsgBox(Err.Description)
         SalvaInTxtComando(Comando)
-        ' Errors matching "*non *valido." end the sub; any other error, at any step, jumps back
-        ' and runs the procedure again.
+        ' Any error, at any step, ends the sub.
         If Err.Description Like "*non *valido." Then
             Resume Uscita
         End If
-        Resume Operazione
+        Resume Uscita
 
 
     End Sub

@@ -36,7 +36,7 @@ err_:
         MsgBox(Err.Description)
         errorImp = True
         SalvaInTxtComando(Comando)
-        Resume Next
+        Exit Sub
 
     End Sub
     Public Sub CreaEseguiSpExport(ByRef Comando As String)
@@ -61,13 +61,13 @@ err_:
         Exit Sub
 err_:
         MsgBox(Err.Description)
-        ' Matching messages end the call unsaved; others save the command and retry the failing
-        ' statement.
+        ' Matching messages end the call unsaved; others save the command and end the
+        ' call.
         If Err.Description Like "*non *valido." Then
             Resume Uscita
         End If
         SalvaInTxtComando(Comando)
-        Resume
+        Resume Uscita
 Uscita:
     End Sub
 
