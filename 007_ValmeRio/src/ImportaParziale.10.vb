@@ -222,12 +222,12 @@ Partial Class ImportaParziale
         cn.Execute(sql)
 
 
-        ' Repeats the head-office check against DataReport. Both passes require UseDDoc = 1, and
+        ' Repeats the head-office check against DataReport. This pass requires UseDReport = 1, and
         ' either one can set the flag.
         sql = " UPDATE TempCambi" & NomePc & " "
         sql = sql & vbCrLf & " SET ErrHQ = 1"
         sql = sql & vbCrLf & "  WHERE "
-        sql = sql & vbCrLf & "  UseDDoc=1"
+        sql = sql & vbCrLf & "  UseDReport=1"
         sql = sql & vbCrLf & "  AND NOT Exists"
         sql = sql & vbCrLf & "  (SELECT inizio FROM [" & NomeDbSynchro & "].[dbo].[Cambi] C1"
         sql = sql & vbCrLf & "  INNER Join [" & NomeDbSynchro & "].[dbo].[Progetti] PR ON PR.id = TempCambi" & NomePc & ".IdProgetto"
@@ -244,7 +244,7 @@ Partial Class ImportaParziale
         sql = " UPDATE TempCambi" & NomePc & " "
         sql = sql & vbCrLf & " SET ErrField = 1"
         sql = sql & vbCrLf & "  WHERE "
-        sql = sql & vbCrLf & "  UseDDoc=1"
+        sql = sql & vbCrLf & "  UseDReport=1"
         sql = sql & vbCrLf & "  AND NOT Exists"
         sql = sql & vbCrLf & "  (SELECT inizio FROM Cambi C1"
         sql = sql & vbCrLf & "  INNER Join Progetti PR ON PR.id = TempCambi" & NomePc & ".IdProgetto"
