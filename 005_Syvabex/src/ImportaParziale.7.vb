@@ -2,11 +2,12 @@ Partial Class ImportaParziale
     Inherits System.Windows.Forms.Form
 
     Private Sub CaricaBudgetSynchro()
-        ' Ignores the error from the drop when this workstation has no scratch table yet. Any
-        ' other error before the loop is skipped silently too.
+        ' Ignores the error from the drop when this workstation has no scratch table yet. Later
+        ' errors are shown by Gest_no_budget.
         On Error Resume Next
-        sql = "drop table TempNomiBudget" & NomePc
+        sql = "drop table " & NomeTabellaSql("TempNomiBudget" & NomePc)
         cn.Execute(sql)
+        On Error GoTo Gest_no_budget
         ' The table name carries NomePc, so each workstation rebuilds only its own copy.
         sql = "create table [TempNomiBudget" & NomePc & "] ("
         sql = sql & vbCrLf & " [IDAutonumber] int Not NULL identity(1,1),"
@@ -59,7 +60,8 @@ Partial Class ImportaParziale
         rrcd1.Open("TempNomiBudget" & NomePc, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
 
-        Do While Not rrcd2.EOF
+        ' When either recordset failed to open, Gest_no_budget has shown why and the loop is skipped.
+        Do While rrcd2.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd1.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd2.EOF
             Nomebudget = Trim("" & rrcd2!Description)
             ' From here on, an error shows its message and resumes at the next statement. One bad
             ' budget does not stop the loop.

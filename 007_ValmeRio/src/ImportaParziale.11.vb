@@ -15,8 +15,9 @@ Partial Friend Class ImportaParziale
         On Error Resume Next
         ' The computer name in the table name keeps each computer's summary apart on the shared cn
         ' database.
-        sql = "drop table TempNomiBudget" & NomePc
+        sql = "drop table " & NomeTabellaSql("TempNomiBudget" & NomePc)
         cn.Execute(sql)
+        On Error GoTo LS_Err
 
 
         sql = "create table [TempNomiBudget" & NomePc & "] ("
@@ -55,10 +56,15 @@ Partial Friend Class ImportaParziale
 
         rrcd2.Open(TblInput, cn_Synchro, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         rrcd1.Open("TempNomiBudget" & NomePc, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
-        Do While Not rrcd2.EOF
+        ' When either recordset failed to open, LS_Err has shown why and the loop is skipped.
+        Do While rrcd2.State = ObjectStateEnum.adStateOpen AndAlso rrcd1.State = ObjectStateEnum.adStateOpen AndAlso Not rrcd2.EOF
             ' The trimmed project Description is the name of that project's budget table on both
             ' connections.
-            Nomebudget = Trim(rrcd2.Fields("Description").Value)
+            If IsDBNull(rrcd2.Fields("Description").Value) Then
+                Nomebudget = ""
+            Else
+                Nomebudget = Trim(rrcd2.Fields("Description").Value)
+            End If
 
 
             ' From here on, any error shows a message and resumes at the next statement, so one
@@ -74,7 +80,7 @@ Partial Friend Class ImportaParziale
                 .Fields("FieldPrev").Value = rrcd2.Fields("FieldPrev").Value
                 .Fields("curr").Value = rrcd2.Fields("descrizione").Value
 
-                If VerificaTabellaInLoco(Nomebudget) Then ' se esiste almeno una riga nella tabella Budget Loco
+                If Nomebudget <> "" AndAlso VerificaTabellaInLoco(Nomebudget) Then ' se esiste almeno una riga nella tabella Budget Loco
                     sql = "select "
                     ' Report currencies above 1001 total BudgetProposal; the others total
                     ' BudgetApproved. The same rule is used at 140 and 161.
@@ -152,7 +158,7 @@ Partial Friend Class ImportaParziale
 
                 ' Conti on cn is rewritten from this budget table first, so the revision sums at
                 ' 179-204 read current figures.
-                If VerificaTabellaInMainDB(Nomebudget) Then ' se esiste updato a livello di conti 
+                If Nomebudget <> "" AndAlso VerificaTabellaInMainDB(Nomebudget) Then ' se esiste updato a livello di conti 
                     sql = "Update conti Set FirstBudget = (Select "
                     If rrcd2.Fields("IdValutaReport").Value > 1001 Then
                         sql = sql & vbCrLf & " sum(BudgetProposal) "
