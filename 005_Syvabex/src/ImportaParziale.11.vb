@@ -271,7 +271,7 @@ en:     sql = " SELECT "
         Me.Cursor = Cursors.Default
         'riposiziono la posizione dello start
         On Error Resume Next
-        If IsNt(PosDgv1) = False Then
+        If IsNt(PosDgv1) = False And PosDaGrid Is DataGridTFV Then
 
             ' The stored Double is converted to an Integer row index. An out-of-range index raises
             ' an error, which is skipped.

@@ -250,7 +250,7 @@ Partial Friend Class ImportaParziale
         On Error Resume Next
         ' CInt rounds PosStart1 to the nearest row index. If the index is out of range, the error
         ' is skipped and the grid stays at the top.
-        If Not IsNothing.IsNt(PosDgv1) Then
+        If Not IsNothing.IsNt(PosDgv1) And PosDaGrid Is DataGridTFE Then
             DataGridTFE.FirstDisplayedScrollingRowIndex = CInt(PosStart1)
             DataGridTFE.Rows(DataGridTFE.FirstDisplayedScrollingRowIndex).Selected = False
             DataGridTFE.Rows(0).Selected = False

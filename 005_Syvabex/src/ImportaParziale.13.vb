@@ -255,9 +255,9 @@ Partial Friend Class ImportaParziale
         On Error Resume Next
         DataGridP.Rows(0).Selected = False
         Cursor.Current = Cursors.Default
-        ' The scroll position and selected row come from the last click on the fixed or euro rate
-        ' grid. A stale index that is out of range only raises an error, which is skipped.
-        If IsNt(PosDgv1) = True Then
+        ' The scroll position and selected row come from the last click in this grid. A stale
+        ' index that is out of range only raises an error, which is skipped.
+        If IsNt(PosDgv1) = True Or Not PosDaGrid Is DataGridP Then
             Exit Sub
         End If
 
@@ -370,6 +370,8 @@ Partial Friend Class ImportaParziale
         If IsNt(DataGridTFV.Rows.Count) = True Then
             Exit Sub
         End If
+        ' A click on a header cell toggles nothing.
+        If e.RowIndex < 0 Then Exit Sub
         Select Case DataGridTFV.Columns(e.ColumnIndex).Name
             Case "Importa"
                 Dim importa As Integer
@@ -382,6 +384,7 @@ Partial Friend Class ImportaParziale
                 ' grid reload.
                 PosStart1 = DataGridTFV.FirstDisplayedScrollingRowIndex
                 PosDgv1 = DataGridTFV.CurrentRow.Index
+                PosDaGrid = DataGridTFV
 
 
                 sql = "create table [TempCambiFissi" + NomePc + "] ("
@@ -421,6 +424,8 @@ Partial Friend Class ImportaParziale
         If IsNt(DataGridTFE.Rows.Count) = True Then
             Exit Sub
         End If
+        ' A click on a header cell toggles nothing.
+        If e.RowIndex < 0 Then Exit Sub
         Select Case DataGridTFE.Columns(e.ColumnIndex).Name
             Case "Importa"
                 Dim importa As Integer
@@ -429,6 +434,7 @@ Partial Friend Class ImportaParziale
 
                 PosStart1 = DataGridTFE.FirstDisplayedScrollingRowIndex
                 PosDgv1 = DataGridTFE.CurrentRow.Index
+                PosDaGrid = DataGridTFE
 
                 If DataGridTFE.Columns(e.ColumnIndex).Name = "Importa" Then
                     sql = "update TempCambi" + NomePc + " set Sel = " & importa

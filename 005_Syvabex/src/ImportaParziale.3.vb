@@ -7,6 +7,8 @@ Partial Class ImportaParziale
 
     Dim PosStart1 As Double
     Dim PosDgv1 As Double
+    ' The grid whose scroll position and current row PosStart1 and PosDgv1 hold.
+    Dim PosDaGrid As DataGridView
 
     ''' <summary>
     ''' Runs the full import of field-office data into the main database. Errors after the handler
@@ -314,6 +316,7 @@ errDett:
         On Error Resume Next
         PosStart1 = DataGrid1.FirstDisplayedScrollingRowIndex
         PosDgv1 = DataGrid1.CurrentRow.Index
+        PosDaGrid = DataGrid1
         On Error Resume Next
 
         Dim id As Double

@@ -273,7 +273,7 @@ Partial Friend Class ImportaParziale
         Cursor.Current = Cursors.Default
         ' The row positions are held as Double and converted to row indexes implicitly, because
         ' Option Strict is Off.
-        If IsNt(PosDgv1) = False Then
+        If IsNt(PosDgv1) = False And PosDaGrid Is DataGrid1 Then
 
 
             DataGrid1.FirstDisplayedScrollingRowIndex = PosStart1

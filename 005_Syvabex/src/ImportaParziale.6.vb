@@ -225,6 +225,8 @@ Partial Class ImportaParziale
         On Error Resume Next
         If DataGridP Is Nothing Then Exit Sub
         If IsNt(DataGridP.Rows.Count) Then Exit Sub
+        ' A click on a header cell toggles nothing.
+        If e.RowIndex < 0 Then Exit Sub
         ' ImpIdWhat, ImpCambi and FieldPrevHQ pass this filter but have no update branch below. A
         ' click on them only records the position and calls RidimensionaTab4.
         Select Case DataGridP.Columns(e.ColumnIndex).Name
@@ -239,10 +241,10 @@ Partial Class ImportaParziale
         ' is written as 1 and a result of 0 stays 0.
         Ctrl = Ctrl * -1
         ' These are recorded after the check state is read and before the updates. Both grid
-        ' handlers write the same two fields, so they always hold the values from whichever grid
-        ' was clicked last.
+        ' handlers write the same two fields, and PosDaGrid names the grid they come from.
         PosStart1 = DataGridP.FirstDisplayedScrollingRowIndex
         PosDgv1 = DataGridP.CurrentRow.Index
+        PosDaGrid = DataGridP
 
         If DataGridP.Columns(e.ColumnIndex).Name = "Sel" Then
             ' The temp table name ends in ApriDbSede.NomePc, so each workstation selects and flags
@@ -293,6 +295,8 @@ Partial Class ImportaParziale
         On Error Resume Next
         If DataGrid1 Is Nothing Then Exit Sub
         If IsNt(DataGrid1.Rows.Count) Then Exit Sub
+        ' A click on a header cell toggles nothing.
+        If e.RowIndex < 0 Then Exit Sub
         ' Only these checkbox columns go on. Any other column leaves before the check state is
         ' read or anything is written.
         Select Case DataGrid1.Columns(e.ColumnIndex).Name
@@ -306,6 +310,7 @@ Partial Class ImportaParziale
         Ctrl = Ctrl * -1
         PosStart1 = DataGrid1.FirstDisplayedScrollingRowIndex
         PosDgv1 = DataGrid1.CurrentRow.Index
+        PosDaGrid = DataGrid1
 
         If DataGrid1.Columns(e.ColumnIndex).Name = "Sel" Then
             sql = "update TempNomiBudget" & ApriDbSede.NomePc & " set Sel = " & Ctrl

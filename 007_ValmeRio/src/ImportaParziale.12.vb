@@ -293,7 +293,7 @@ Partial Friend Class ImportaParziale
         ' PosStart1 is used as the row index to scroll to. An out-of-range value is skipped under
         ' Resume Next. The restored row and row 0 are then deselected so that no row appears
         ' selected.
-        If Not IsNt(PosDgv1) Then
+        If Not IsNt(PosDgv1) And PosDaGrid Is DataGridTFV Then
             DataGridTFV.FirstDisplayedScrollingRowIndex = PosStart1
             DataGridTFV.Rows(DataGridTFV.FirstDisplayedScrollingRowIndex).Selected = False
             DataGridTFV.Rows(0).Selected = False

@@ -290,7 +290,7 @@ Partial Class ImportaParziale
 
         ' PosStart1 is a Double converted to a row index, so 2.5 becomes 2. An index beyond the
         ' rows raises an error that Resume Next skips.
-        If Not IsNt(PosDgv1) Then
+        If Not IsNt(PosDgv1) And PosDaGrid Is DataGridTFE Then
             DataGridTFE.FirstDisplayedScrollingRowIndex() = PosStart1
             ' Binding selects a row by default. Clearing it leaves nothing highlighted on open.
             DataGridTFE.Rows(DataGridTFE.FirstDisplayedScrollingRowIndex).Selected = False

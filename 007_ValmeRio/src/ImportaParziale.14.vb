@@ -3,6 +3,9 @@ Imports System.Data.SqlClient
 Partial Class ImportaParziale
     Inherits System.Windows.Forms.Form
 
+    ''' <summary>The grid whose scroll position and current row PosStart1 and PosDgv1 hold.</summary>
+    Private PosDaGrid As DataGridView
+
     Private Sub RidimensionaTab4()
 
         ' With On Error Resume Next every failing step is skipped, such as Rows(0) on an empty
@@ -257,9 +260,9 @@ Partial Class ImportaParziale
         DataGridP.Rows(0).Selected = False
         Cursor.Current = Cursors.Default
 
-        ' This restores the scroll and selection saved by the last click handler, so after a
+        ' This restores the scroll and selection saved by the last click in this grid, so after a
         ' checkbox toggle the user stays on the row just edited.
-        If IsNt(PosDgv1) = False Then
+        If IsNt(PosDgv1) = False And PosDaGrid Is DataGridP Then
 
             DataGridP.FirstDisplayedScrollingRowIndex = CInt(PosStart1)
             DataGridP.Rows(DataGridP.FirstDisplayedScrollingRowIndex).Selected = False
@@ -302,6 +305,8 @@ Partial Class ImportaParziale
             ' position and reloads the grid.
             Case "FieldPrev", "FieldPrevHQ", "Sel"
 
+                If e.RowIndex < 0 Then Exit Sub
+
                 sm = ControllaCheckCell(DataGridP, e.ColumnIndex)
 
                 ' The stored flag is the negated result of ControllaCheckCell, so a result of 1 is
@@ -312,6 +317,7 @@ Partial Class ImportaParziale
                 ' RidimensionaTab4 rebinds the grid to a new table and would otherwise lose them.
                 PosStart1 = DataGridP.FirstDisplayedScrollingRowIndex
                 PosDgv1 = DataGridP.CurrentRow.Index
+                PosDaGrid = DataGridP
 
                 Select Case DataGridP.Columns(e.ColumnIndex).Name
 
@@ -375,6 +381,8 @@ Partial Class ImportaParziale
         If DataGrid1 Is Nothing Then Exit Sub
 
         If IsNt(DataGrid1.Rows.Count) = True Then Exit Sub
+        ' A click on a header cell toggles nothing.
+        If e.RowIndex < 0 Then Exit Sub
 
 
         Select Case DataGrid1.Columns(e.ColumnIndex).Name
@@ -395,6 +403,7 @@ Partial Class ImportaParziale
 
                 PosStart1 = DataGrid1.FirstDisplayedScrollingRowIndex
                 PosDgv1 = DataGrid1.CurrentRow.Index
+                PosDaGrid = DataGrid1
 
                 Select Case DataGrid1.Columns(e.ColumnIndex).Name
 
@@ -439,6 +448,8 @@ Partial Class ImportaParziale
         If DataGridTFV Is Nothing Then Exit Sub
 
         If IsNt(DataGridTFV.Rows.Count) = True Then Exit Sub
+        ' A click on a header cell toggles nothing.
+        If e.RowIndex < 0 Then Exit Sub
 
         Select Case DataGridTFV.Columns(e.ColumnIndex).Name
 
@@ -448,6 +459,7 @@ Partial Class ImportaParziale
                 sm = sm * -1
                 PosStart1 = DataGridTFV.FirstDisplayedScrollingRowIndex
                 PosDgv1 = DataGridTFV.CurrentRow.Index
+                PosDaGrid = DataGridTFV
 
 
                 If DataGridTFV.Columns(e.ColumnIndex).Name = "Importa" Then
@@ -477,6 +489,8 @@ Partial Class ImportaParziale
         If DataGridTFE Is Nothing Then Exit Sub
 
         If IsNt(DataGridTFE.Rows.Count) = True Then Exit Sub
+        ' A click on a header cell toggles nothing.
+        If e.RowIndex < 0 Then Exit Sub
 
         Select Case DataGridTFE.Columns(e.ColumnIndex).Name
 
@@ -486,6 +500,7 @@ Partial Class ImportaParziale
                 sm = sm * -1
                 PosStart1 = DataGridTFE.FirstDisplayedScrollingRowIndex
                 PosDgv1 = DataGridTFE.CurrentRow.Index
+                PosDaGrid = DataGridTFE
 
                 If DataGridTFE.Columns(e.ColumnIndex).Name = "Importa" Then
 

@@ -676,6 +676,7 @@ Errore:
         On Error Resume Next
         PosStart1 = DataGrid1.FirstDisplayedScrollingRowIndex
         PosDgv1 = DataGrid1.CurrentRow.Index
+        PosDaGrid = DataGrid1
 		On Error Resume Next
 
 

@@ -323,7 +323,7 @@ Err_:
         ' Brings back the earlier scroll position and selected row. PosStart1 and PosDgv1 are
         ' Doubles turned into row indexes. An index out of range after a reload is passed over by
         ' On Error Resume Next.
-        If IsNt(PosDgv1) = False Then
+        If IsNt(PosDgv1) = False And PosDaGrid Is DataGrid1 Then
             DataGrid1.FirstDisplayedScrollingRowIndex = PosStart1
             DataGrid1.Rows(DataGrid1.FirstDisplayedScrollingRowIndex).Selected = False
             DataGrid1.Rows(0).Selected = False
