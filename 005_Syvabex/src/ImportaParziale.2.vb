@@ -19,15 +19,16 @@ Partial Friend Class ImportaParziale
 
         If MsgBox("Importo i Previsionali dal Loco? ", MsgBoxStyle.YesNo) = MsgBoxResult.No Then Exit Sub
 
-        ' Errors are ignored while the year is read, so a non-numeric answer does not raise here.
+        ' Errors are ignored while the year is read. An answer that cannot become a Short ends the
+        ' action.
         On Error Resume Next
-        Anno = InputBox("Progetti movimentati nell'Anno ", "Anno", Year(Today))
-        If IsNumeric(Anno) = False Then Exit Sub
+        Dim AnnoDigitato As String = InputBox("Progetti movimentati nell'Anno ", "Anno", Year(Today))
+        If Not Short.TryParse(AnnoDigitato, Anno) Then Exit Sub
         If IsNothing.IsNt(Anno) = True Then Exit Sub
 
         CmdPlay_Click(Me)
-        ' errHandler shows the message and resumes at the next statement, so a failing step never
-        ' aborts the run. Later steps still execute and "Done!!!" is still shown.
+        ' errHandler shows the message, closes the connection and ends the import, so a failing
+        ' step stops the later ones.
         On Error GoTo errHandler
         cn_Synchro.Open(ConnServer)
         Comunica.Visible = True
@@ -170,7 +171,9 @@ Partial Friend Class ImportaParziale
         Exit Sub
 errHandler:
         MsgBox(Err.Description)
-        Resume Next
+        If cn_Synchro.State <> ADODB.ObjectStateEnum.adStateClosed Then cn_Synchro.Close()
+        CmdStop_Click(Me)
+        ProgressBar1.Visible = False
 	End Sub
 
     ''' <summary>

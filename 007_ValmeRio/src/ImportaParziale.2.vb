@@ -16,14 +16,14 @@ Partial Friend Class ImportaParziale
         If IsNothing.IsNt(NomeDbSynchro) Then Exit Sub
         If MsgBox("Importo i Previsionali ? ", MsgBoxStyle.YesNo) = MsgBoxResult.No Then Exit Sub
         ' While the prompt is read, conversion errors are ignored. An answer that cannot become a
-        ' Short leaves Anno as it was.
+        ' Short ends the action.
         On Error Resume Next
-        Anno = InputBox("Progetti movimentati dall'Anno ", "Anno", Year(Today))
-        If Not IsNumeric(Anno) Then Exit Sub
+        Dim AnnoDigitato As String = InputBox("Progetti movimentati dall'Anno ", "Anno", Year(Today))
+        If Not Short.TryParse(AnnoDigitato, Anno) Then Exit Sub
         If IsNothing.IsNt(Anno) Then Exit Sub
         ProgressBar1.Visible = True
-        ' ErrorHandler resumes at the next statement without any message. A failed query or import
-        ' is skipped, and the later steps still run.
+        ' ErrorHandler shows the error, closes the connection and ends the import. A failed query
+        ' or import stops the later steps.
         On Error GoTo ErrorHandler
         cn_Synchro.Open(ConnServer)
         ProgressBar1.Visible = True
@@ -154,7 +154,9 @@ Uscita:
         Exit Sub
 
 ErrorHandler:
-        Resume Next
+        MsgBox(Err.Description)
+        If cn_Synchro.State <> ADODB.ObjectStateEnum.adStateClosed Then cn_Synchro.Close()
+        Resume Uscita
     End Sub
 
     ''' <summary>
