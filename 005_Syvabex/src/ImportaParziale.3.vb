@@ -329,6 +329,7 @@ errDett:
         ' The import is offered only when the row's Budget cell has a value.
         If IsNt(idBudget) = False Then
             If MsgBox("Vuoi importare il budget del progetto " & DataGrid1.Rows.Item(DataGrid1.CurrentRow.Index).Cells("descrizione").Value & " ?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
+                Err.Clear()
                 cn_Synchro.Open(StringaSynchro)
 
                 With DataGrid1.Rows.Item(DataGrid1.CurrentRow.Index).Cells("id")
@@ -340,8 +341,12 @@ errDett:
                 End With
                 cn_Synchro.Close()
 
-                Call AggRiepBudget(id)
-                Call Ridimensiona()
+                If Err.Number <> 0 Then
+                    MsgBox(Err.Description)
+                Else
+                    Call AggRiepBudget(id)
+                    Call Ridimensiona()
+                End If
             End If
         End If
 

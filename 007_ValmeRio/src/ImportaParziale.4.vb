@@ -598,12 +598,13 @@ Errore:
 		Import_tipocontributo(Nome_Db, NomeDbSynchro)
 		
 		
-    ' This replaces the Errore handler. Errors in the closing steps and in the TempDatePD queries
-    ' are skipped with no message.
+    ' This replaces the Errore handler. Errors in the closing steps are skipped with no message.
+    ' Errors in the TempDatePD queries are shown and stop the handler before the synchro date.
     On Error Resume Next
 
     cn_Synchro.Close()
     cn_Synchro.Close()
+        On Error GoTo ErroreDate
         ' TempDatePD plus NomePc gives a separate table for each computer. Only rows with Source
         ' 'Output' are cleared and rebuilt, and 'Source' rows are left as they are.
         sql = "DELETE FROM TempDatePD" & NomePc
@@ -659,6 +660,11 @@ Errore:
 Errore: 
 		VB.MsgBox(Err.Description)
 		Resume Next
+ErroreDate:
+		VB.MsgBox(Err.Description)
+		Me.Cursor = Cursors.Default
+		ProgressBar1.Visible = False
+		Comunica.Visible = False
 	End Sub
 	
 	Private Sub DataGrid1_DoubleClick(ByVal sender As Object, ByVal e As EventArgs) Handles DataGrid1.DoubleClick
@@ -695,6 +701,7 @@ Errore:
 
                 ' The budget import needs cn_Synchro open on StringaSynchro, and it is closed
                 ' again before the summary update.
+                Err.Clear()
                 cn_Synchro.Open(StringaSynchro)
 
 
@@ -709,8 +716,12 @@ Errore:
                 cn_Synchro.Close()
                 ' Uses xidprogetto, the id read before the import, not the value just written back
                 ' to the cell.
-                AggRiepBudget(xidprogetto)
-                Ridimensiona()
+                If Err.Number <> 0 Then
+                    MsgBox(Err.Description)
+                Else
+                    AggRiepBudget(xidprogetto)
+                    Ridimensiona()
+                End If
             End If
         End If
 
