@@ -24,26 +24,29 @@ Partial Class ImportaParziale
         ' is opened and closed inside it.
         rrcd0.Open("select * from elencosedi where idsede > 1", cn_Synchro, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         Do While rrcd0.EOF = False
+            ' A site with no date in the synchro database gets the balance date from
+            ' F_DataBilancio.
+            If IsDBNull(rrcd0.Fields("idDataInvio").Value) = True Then
+                rrcd0.Fields("idDataInvio").Value = DataOggi
+            End If
             DataQEsiste = rrcd0.Fields("idDataInvio").Value
             rrcd1 = New ADODB.Recordset
             rrcd1.Open("select * from elencosedi where idsede =" & rrcd0.Fields("idsede").Value, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-            ' A site with no date in the synchro database gets the balance date from
-            ' F_DataBilancio.
-            If IsNt(DataQEsiste) = True Then
-                rrcd0.Fields("idDataInvio").Value = DataOggi
+            ' A site missing locally only has its synchro row updated.
+            If Not rrcd1.EOF Then
+                If IsDBNull(rrcd1.Fields("idDataInvio").Value) = True Then
+                    rrcd1.Fields("idDataInvio").Value = DataOggi
+                End If
+                DataCurrA = rrcd1.Fields("idDataInvio").Value
+                ' The local date only moves forward: an earlier local date takes the synchro value,
+                ' and a later local date is kept.
+                If DataCurrA < DataQEsiste Then
+                    rrcd1.Fields("idDataInvio").Value = rrcd0.Fields("idDataInvio").Value
+                End If
+                rrcd1.Update()
             End If
-            If IsNt(DataCurrA) = True Then
-                rrcd1.Fields("idDataInvio").Value = DataOggi
-            End If
-            DataCurrA = rrcd1.Fields("idDataInvio").Value
-            ' The local date only moves forward: an earlier local date takes the synchro value,
-            ' and a later local date is kept.
-            If DataCurrA < DataQEsiste Then
-                rrcd1.Fields("idDataInvio").Value = rrcd0.Fields("idDataInvio").Value
-            End If
-            ' Both recordsets are written on every pass, even when no field changed.
+            ' The synchro row is written on every pass, even when no field changed.
             rrcd0.Update()
-            rrcd1.Update()
             rrcd1.Close()
             rrcd0.MoveNext()
         Loop
@@ -51,10 +54,19 @@ Partial Class ImportaParziale
         rrcd0 = New ADODB.Recordset
         cn_Synchro.Close()
         Exit Sub
-' Any failing statement, such as a site row missing locally, is skipped and the loop goes on with
-' the next statement.
+' Any failing statement shows its message, pending edits are cancelled and the recordsets and
+' synchro connection are closed.
 Err_:
-        Resume Next
+        MsgBox(Err.Description)
+        Resume Chiudi_
+Chiudi_:
+        On Error Resume Next
+        rrcd1.CancelUpdate()
+        rrcd1.Close()
+        rrcd0.CancelUpdate()
+        rrcd0.Close()
+        rrcd0 = New ADODB.Recordset
+        cn_Synchro.Close()
     End Sub
 
 
