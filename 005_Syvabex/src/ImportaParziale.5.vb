@@ -12,7 +12,7 @@ Partial Friend Class ImportaParziale
         ' Errors are ignored here, so the drop fails silently when the table does not exist yet.
         ' The table is rebuilt each time the form is shown, and the NomePc suffix gives each
         ' machine its own copy.
-        sql = "drop table TempDatePD" & NomePc
+        sql = "drop table [TempDatePD" & NomePc & "]"
         cn.Execute(sql)
 
         sql = "CREATE TABLE [TempDatePD" & NomePc & "] ("
@@ -89,7 +89,7 @@ Partial Friend Class ImportaParziale
         cn.Execute(sql)
 
         ' 'Output' rows hold the same per-site maximums from the main database.
-        sql = "INSERT INTO TempDatePD" & NomePc & " ("
+        sql = "INSERT INTO [TempDatePD" & NomePc & "] ("
         sql = sql & vbCrLf & "  Source "
         sql = sql & vbCrLf & " , idSede  "
         sql = sql & vbCrLf & " , NumeroTransazione  "

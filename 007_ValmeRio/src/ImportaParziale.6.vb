@@ -15,7 +15,7 @@ Partial Friend Class ImportaParziale
 
         ' The table name carries the PC name, so each PC gets its own table; dropping first lets a
         ' rerun recreate it, and the error when the table does not exist yet is ignored.
-        sql = "drop table TempDatePD" & NomePc
+        sql = "drop table [TempDatePD" & NomePc & "]"
         cn.Execute(sql)
         sql = "CREATE TABLE [TempDatePD" & NomePc & "] ("
         sql = sql & vbNewLine & "  [id] int NOT NULL identity(1,1)"
@@ -91,7 +91,7 @@ Partial Friend Class ImportaParziale
         sql = sql & vbNewLine & " idSede  "
         cn.Execute(sql)
 
-        sql = "INSERT INTO TempDatePD" & NomePc & " ("
+        sql = "INSERT INTO [TempDatePD" & NomePc & "] ("
         sql = sql & vbNewLine & "  Source "
         sql = sql & vbNewLine & " , idSede  "
         sql = sql & vbNewLine & " , NumeroTransazione  "
