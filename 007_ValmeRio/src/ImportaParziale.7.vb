@@ -245,7 +245,13 @@ Partial Class ImportaParziale
             ' database. This ties IdProgetto to the ID of the row being updated.
             sql = sql & vbCrLf & " WHERE NOT EXISTS (SELECT IdProgetto FROM " & NomeDbSynchro & ".dbo.CambiFissi WHERE IdProgetto = " & Nome_Db & ".dbo.TempNomiBudget" & NomePc & ".ID)"
             sql = sql & vbCrLf & " AND NOT EXISTS (SELECT IdProgetto FROM " & NomeDbSynchro & ".dbo.CambiDiretti WHERE IdProgetto = " & Nome_Db & ".dbo.TempNomiBudget" & NomePc & ".ID)"
+            Err.Clear()
             cn.Execute(sql)
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description, MsgBoxStyle.Exclamation)
+                sql = "Update TempNomiBudget" & NomePc & " set ImpCambi =0 "
+                cn.Execute(sql)
+            End If
             Call Ridimensiona()
             Exit Sub
         End If
