@@ -11,7 +11,12 @@ Partial Friend Class ImportaParziale
 
         On Error Resume Next
         cn_Synchro.Close()
+        Err.Clear()
         cn_Synchro.Open(StringaSynchro)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Sub
+        End If
 
         Dim RsImportCambio As New ADODB.Recordset
 
@@ -33,7 +38,7 @@ Partial Friend Class ImportaParziale
         sql = "SELECT * FROM TempNomiBudget" & NomePc & " WHERE ID =" & C_Prog
         rrcd1.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
-        Do While Not RsImportCambio.EOF
+        Do While RsImportCambio.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not RsImportCambio.EOF
             Nomebudget = Trim(RsImportCambio.Fields("Description").Value)
 
             With rrcd1

@@ -10,7 +10,12 @@ Partial Friend Class ImportaParziale
         ' not open yet.
         On Error Resume Next
         cn_Synchro.Close()
+        Err.Clear()
         cn_Synchro.Open(StringaSynchro)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Sub
+        End If
 
         Dim rsProg As New Recordset
 
@@ -36,7 +41,7 @@ Partial Friend Class ImportaParziale
         sql = "SELECT * FROM TempNomiBudget" & NomePc & " WHERE ID =" & C_Prog
         rrcd1.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
-        Do While Not rsProg.EOF
+        Do While rsProg.State = ObjectStateEnum.adStateOpen AndAlso Not rsProg.EOF
 
             Nomebudget = Trim(rsProg.Fields("Description").Value)
             With rrcd1
