@@ -156,10 +156,9 @@ Partial Friend Class ImportaParziale
             cn_Synchro.Close()
 
             '''a  qual punto popolo la tabella projectbudget partendo DA DataGrid1, cioè i progetti importati
-            On Error Resume Next
+            On Error GoTo errori
 
-            ' From here errors are ignored with no message, so a failed budget import moves
-            ' straight on.
+            ' From here a failed budget import shows its message through errori.
             C_rig = 0
             Do While C_rig < DataGrid1.Rows.Count
                 ' Only rows with a budget value are offered for import.
@@ -183,11 +182,13 @@ Partial Friend Class ImportaParziale
                         AggRiepBudget(idProgetto_DaImpostare)
                     End If
                 End If
-                ' Moves the grid selection to the next row.
+                ' Moves the grid selection to the next row. Past the last row the index is out of
+                ' range and the error is ignored.
+                On Error Resume Next
                 DataGrid1.Rows(C_rig).Selected = False
                 C_rig = C_rig + 1
                 DataGrid1.Rows(C_rig).Selected = True
-                On Error Resume Next
+                On Error GoTo errori
             Loop
             ' Closes again in case the loop left the connection open; an error on an already
             ' closed connection is ignored.

@@ -176,7 +176,7 @@ Partial Friend Class ImportaParziale
             Do Until pos = DataGrid1.Rows.Count
 
                 ' Rows with no Budget value are skipped without asking.
-                If IsNt(DataGrid1.Rows(pos).Cells.Item("Budget")) = True Then
+                If IsNt(DataGrid1.Rows(pos).Cells.Item("Budget").Value) = True Then
 
                 Else
 
@@ -202,9 +202,8 @@ Partial Friend Class ImportaParziale
                 End If
 
 
-                ' From here on, errors are skipped silently, so a failed budget import in a later
-                ' row shows no message.
-                On Error Resume Next
+                ' Errors in later rows are still reported by the handler.
+                On Error GoTo Err_Command10
                 pos = pos + 1
             Loop
 
