@@ -121,10 +121,10 @@ ehhhhho:
 
                 Isovaluta = ""
 
-                ' Skips an empty code or a header cell equal to "code" in any letter case. This
-                ' does not restart the loop: the lines below then work on the following record.
+                ' Skips an empty code or a header cell equal to "code" in any letter case. The
+                ' row is left in the scratch table and the loop moves on to the next record.
                 If IsNt(rrcd0.Fields("IsoValuta").Value) Or LCase(rrcd0.Fields("IsoValuta").Value) Like "code" Then
-                    rrcd0.MoveNext()
+                    GoTo ELTASSO
                 End If
 
                 ' Any code starting with "eur", in any case, is stored as "Euro".
@@ -151,8 +151,8 @@ ehhhhho:
                 ' The cell text has the form "dd Mon yyyy", for example "01 Jan 2023", which
                 ' becomes "01/01/2023". Then mese = 2 (the length of the part before the first
                 ' "/"), posizione1 = 6, and the year is Mid(s, 7, 4) = "2023". The number before
-                ' the month name goes into the month argument of DateSerial and the number after
-                ' it into the day argument, so here DateSerial(2023, 1, 1).
+                ' the month name goes into the day argument of DateSerial and the month number
+                ' into the month argument, so here DateSerial(2023, 1, 1).
                 If Inizio Like "*Jan*" Then
                     Inizio = Replace(Inizio, " Jan ", "/01/")
                     mese = 0
@@ -161,7 +161,7 @@ ehhhhho:
                     posizione1 = InStr(mese + 2, Inizio, "/")
 
 
-                    ValoreCambioDate = DateSerial(CInt(Mid(Inizio, posizione1 + 1, 4)), CInt(Strings.Left(Inizio, mese)), CInt(Mid(Inizio, mese + 2, posizione1 - (mese + 1) - 1)))
+                    ValoreCambioDate = DateSerial(CInt(Mid(Inizio, posizione1 + 1, 4)), CInt(Mid(Inizio, mese + 2, posizione1 - (mese + 1) - 1)), CInt(Strings.Left(Inizio, mese)))
 
                 End If
 
@@ -173,7 +173,7 @@ ehhhhho:
                     mese = InStr(1, Inizio, "/") - 1
                     posizione1 = InStr(mese + 2, Inizio, "/")
 
-                    ValoreCambioDate = DateSerial(CInt(Mid(Inizio, posizione1 + 1, 4)), CInt(Strings.Left(Inizio, mese)), CInt(Mid(Inizio, mese + 2, posizione1 - (mese + 1) - 1)))
+                    ValoreCambioDate = DateSerial(CInt(Mid(Inizio, posizione1 + 1, 4)), CInt(Mid(Inizio, mese + 2, posizione1 - (mese + 1) - 1)), CInt(Strings.Left(Inizio, mese)))
                 End If
 
                 If Inizio Like "*Mar*" Then
@@ -184,7 +184,7 @@ ehhhhho:
                     mese = InStr(1, Inizio, "/") - 1
                     posizione1 = InStr(mese + 2, Inizio, "/")
 
-                    ValoreCambioDate = DateSerial(CInt(Mid(Inizio, posizione1 + 1, 4)), CInt(Strings.Left(Inizio, mese)), CInt(Mid(Inizio, mese + 2, posizione1 - (mese + 1) - 1)))
+                    ValoreCambioDate = DateSerial(CInt(Mid(Inizio, posizione1 + 1, 4)), CInt(Mid(Inizio, mese + 2, posizione1 - (mese + 1) - 1)), CInt(Strings.Left(Inizio, mese)))
                 End If
 
                 If Inizio Like "*Apr*" Then
@@ -195,7 +195,7 @@ ehhhhho:
                     mese = InStr(1, Inizio, "/") - 1
                     posizione1 = InStr(mese + 2, Inizio, "/")
 
-                    ValoreCambioDate = DateSerial(CInt(Mid(Inizio, posizione1 + 1, 4)), CInt(Strings.Left(Inizio, mese)), CInt(Mid(Inizio, mese + 2, posizione1 - (mese + 1) - 1)))
+                    ValoreCambioDate = DateSerial(CInt(Mid(Inizio, posizione1 + 1, 4)), CInt(Mid(Inizio, mese + 2, posizione1 - (mese + 1) - 1)), CInt(Strings.Left(Inizio, mese)))
                 End If
 
                 If Inizio Like "*May*" Then
@@ -206,7 +206,7 @@ ehhhhho:
                     mese = InStr(1, Inizio, "/") - 1
                     posizione1 = InStr(mese + 2, Inizio, "/")
 
-                    ValoreCambioDate = DateSerial(CInt(Mid(Inizio, posizione1 + 1, 4)), CInt(Strings.Left(Inizio, mese)), CInt(Mid(Inizio, mese + 2, posizione1 - (mese + 1) - 1)))
+                    ValoreCambioDate = DateSerial(CInt(Mid(Inizio, posizione1 + 1, 4)), CInt(Mid(Inizio, mese + 2, posizione1 - (mese + 1) - 1)), CInt(Strings.Left(Inizio, mese)))
                 End If
 
                 If Inizio Like "*Jun*" Then
@@ -217,7 +217,7 @@ ehhhhho:
                     mese = InStr(1, Inizio, "/") - 1
                     posizione1 = InStr(mese + 2, Inizio, "/")
 
-                    ValoreCambioDate = DateSerial(CInt(Mid(Inizio, posizione1 + 1, 4)), CInt(Strings.Left(Inizio, mese)), CInt(Mid(Inizio, mese + 2, posizione1 - (mese + 1) - 1)))
+                    ValoreCambioDate = DateSerial(CInt(Mid(Inizio, posizione1 + 1, 4)), CInt(Mid(Inizio, mese + 2, posizione1 - (mese + 1) - 1)), CInt(Strings.Left(Inizio, mese)))
                 End If
 
                 If Inizio Like "*Jul*" Then
@@ -228,7 +228,7 @@ ehhhhho:
                     mese = InStr(1, Inizio, "/") - 1
                     posizione1 = InStr(mese + 2, Inizio, "/")
 
-                    ValoreCambioDate = DateSerial(CInt(Mid(Inizio, posizione1 + 1, 4)), CInt(Strings.Left(Inizio, mese)), CInt(Mid(Inizio, mese + 2, posizione1 - (mese + 1) - 1)))
+                    ValoreCambioDate = DateSerial(CInt(Mid(Inizio, posizione1 + 1, 4)), CInt(Mid(Inizio, mese + 2, posizione1 - (mese + 1) - 1)), CInt(Strings.Left(Inizio, mese)))
                 End If
 
                 ' August is matched only as "Ago". A cell holding " Aug " keeps the date converted
@@ -241,7 +241,7 @@ ehhhhho:
                     mese = InStr(1, Inizio, "/") - 1
                     posizione1 = InStr(mese + 2, Inizio, "/")
 
-                    ValoreCambioDate = DateSerial(CInt(Mid(Inizio, posizione1 + 1, 4)), CInt(Strings.Left(Inizio, mese)), CInt(Mid(Inizio, mese + 2, posizione1 - (mese + 1) - 1)))
+                    ValoreCambioDate = DateSerial(CInt(Mid(Inizio, posizione1 + 1, 4)), CInt(Mid(Inizio, mese + 2, posizione1 - (mese + 1) - 1)), CInt(Strings.Left(Inizio, mese)))
                 End If
 
                 If Inizio Like "*Sep*" Then
@@ -252,7 +252,7 @@ ehhhhho:
                     mese = InStr(1, Inizio, "/") - 1
                     posizione1 = InStr(mese + 2, Inizio, "/")
 
-                    ValoreCambioDate = DateSerial(CInt(Mid(Inizio, posizione1 + 1, 4)), CInt(Strings.Left(Inizio, mese)), CInt(Mid(Inizio, mese + 2, posizione1 - (mese + 1) - 1)))
+                    ValoreCambioDate = DateSerial(CInt(Mid(Inizio, posizione1 + 1, 4)), CInt(Mid(Inizio, mese + 2, posizione1 - (mese + 1) - 1)), CInt(Strings.Left(Inizio, mese)))
                 End If
 
                 If Inizio Like "*Oct*" Then
@@ -263,7 +263,7 @@ ehhhhho:
                     mese = InStr(1, Inizio, "/") - 1
                     posizione1 = InStr(mese + 2, Inizio, "/")
 
-                    ValoreCambioDate = DateSerial(CInt(Mid(Inizio, posizione1 + 1, 4)), CInt(Strings.Left(Inizio, mese)), CInt(Mid(Inizio, mese + 2, posizione1 - (mese + 1) - 1)))
+                    ValoreCambioDate = DateSerial(CInt(Mid(Inizio, posizione1 + 1, 4)), CInt(Mid(Inizio, mese + 2, posizione1 - (mese + 1) - 1)), CInt(Strings.Left(Inizio, mese)))
                 End If
 
                 If Inizio Like "*Nov*" Then
@@ -274,7 +274,7 @@ ehhhhho:
                     mese = InStr(1, Inizio, "/") - 1
                     posizione1 = InStr(mese + 2, Inizio, "/")
 
-                    ValoreCambioDate = DateSerial(CInt(Mid(Inizio, posizione1 + 1, 4)), CInt(Strings.Left(Inizio, mese)), CInt(Mid(Inizio, mese + 2, posizione1 - (mese + 1) - 1)))
+                    ValoreCambioDate = DateSerial(CInt(Mid(Inizio, posizione1 + 1, 4)), CInt(Mid(Inizio, mese + 2, posizione1 - (mese + 1) - 1)), CInt(Strings.Left(Inizio, mese)))
                 End If
 
                 If Inizio Like "*Dec*" Then
@@ -285,7 +285,7 @@ ehhhhho:
                     mese = InStr(1, Inizio, "/") - 1
                     posizione1 = InStr(mese + 2, Inizio, "/")
 
-                    ValoreCambioDate = DateSerial(CInt(Mid(Inizio, posizione1 + 1, 4)), CInt(Strings.Left(Inizio, mese)), CInt(Mid(Inizio, mese + 2, posizione1 - (mese + 1) - 1)))
+                    ValoreCambioDate = DateSerial(CInt(Mid(Inizio, posizione1 + 1, 4)), CInt(Mid(Inizio, mese + 2, posizione1 - (mese + 1) - 1)), CInt(Strings.Left(Inizio, mese)))
                 End If
 
 
@@ -700,6 +700,7 @@ ehh:
                 With rrcd1
                     ' Reads the first row that has a date in the chosen column.
                     .Open("select * from TmpCambiUN" & NomePc & " where not col" & ColDate & " is null", cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+                    Try
 
                     ' Fields is zero-based and field 0 is idAutonumber, so index n is Coln.
                     sql = .Fields(ColDate).Value
@@ -708,7 +709,9 @@ ehh:
                     DataComodo = DateSerial(Year(sql), Month(sql), Day(sql))
 
 
+                    Finally
                     .Close()
+                    End Try
                 End With
                 Text2.Focus()
             End If
