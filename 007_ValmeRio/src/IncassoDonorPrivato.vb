@@ -41,9 +41,8 @@ Friend Class IncassoDonorPrivato
 	Dim iii As Double
 
 	Private Sub Aggiorna_Lgg()
-		' From here on an error doesn't stop the routine, so later rows are still attempted if one
-		' step fails.
-		On Error Resume Next
+		' From here on an error stops the routine and shows its description.
+		On Error GoTo ERR_Renamed
 		' The branch is taken from the project only for ids above 10000001. For project 10000001
 		' the branch picked in ComboSede stays.
 		If IsNt(C_ProgettoRendiconto) = False And C_ProgettoRendiconto > 10000001 Then
@@ -108,6 +107,7 @@ Friend Class IncassoDonorPrivato
 		' DValuta and AValuta always end up 0 on every row.
 		rrcd4("DValuta").Value = rrcd4("importodepositi").Value * 0
 		rrcd4("AValuta").Value = rrcd4("importoprelievi").Value * 0
+		On Error GoTo ERR_Renamed
 		rrcd4.Update()
 		rrcd4.AddNew()
 		rrcd4("idprogetto").Value = 10000001
@@ -148,6 +148,7 @@ Friend Class IncassoDonorPrivato
 		rrcd4("DValuta").Value = rrcd4("importodepositi").Value * 0
 		rrcd4("AValuta").Value = rrcd4("importoprelievi").Value * 0
 
+		On Error GoTo ERR_Renamed
 		rrcd4.Update()
 		rrcd4.AddNew()
 
@@ -187,6 +188,7 @@ Friend Class IncassoDonorPrivato
 		rrcd4("DValuta").Value = rrcd4("importodepositi").Value * 0
 		rrcd4("AValuta").Value = rrcd4("importoprelievi").Value * 0
 
+		On Error GoTo ERR_Renamed
 		rrcd4.Update()
 		rrcd4.AddNew()
 		rrcd4("idprogetto").Value = 10000001
@@ -230,6 +232,7 @@ Friend Class IncassoDonorPrivato
 		rrcd4("DValuta").Value = rrcd4("importodepositi").Value * 0
 		rrcd4("AValuta").Value = rrcd4("importoprelievi").Value * 0
 
+		On Error GoTo ERR_Renamed
 		rrcd4.Update()
 		rrcd4.Close()
 		' Runs after the four rows are saved and closed, with the same transaction number.
@@ -237,6 +240,9 @@ Friend Class IncassoDonorPrivato
 		MsgBox(S_InfoRcdNr & iii)
 
 L0:
+		' A row left half-written by a failed Update is dropped, so Close_rrcd can close rrcd4.
+		On Error Resume Next
+		If rrcd4.EditMode <> EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
 		Close_rrcd()
 
 		Exit Sub
@@ -1014,8 +1020,10 @@ EventExitSub:
 				' The rate shown is gross over net to six decimals, only for currency ids above
 				' 1001. Gross 1000 and net 810 give 1.234568. Other currencies reset the gross
 				' amount to 0,00 and show a rate of 1.
-				xRate = Math.Round(grossbirr.Text / NetTransferred.Text, 6)
-				ExchangeRate.Text = FormatNumber(xRate, 6)
+				If NetTransferred.Text <> 0 Then
+					xRate = Math.Round(grossbirr.Text / NetTransferred.Text, 6)
+					ExchangeRate.Text = FormatNumber(xRate, 6)
+				End If
 			Else
 				grossbirr.Text = "0,00"
 				ExchangeRate.Text = FormatNumber(1, 6)

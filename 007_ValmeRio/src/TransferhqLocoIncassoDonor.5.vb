@@ -490,8 +490,10 @@ Partial Friend Class TransferhqLocoIncassoDonor
 
 				' Reverse rate = gross / net to 6 decimals. For example, 1000 / 810 gives
 				' 1.234568. Only currencies above 1001 get a computed rate.
-				xRate = Math.Round(grossbirr.Text / NetTransferred.Text, 6)
-				ExchangeRate.Text = FormatNumber(xRate, 6)
+				If NetTransferred.Text <> 0 Then
+					xRate = Math.Round(grossbirr.Text / NetTransferred.Text, 6)
+					ExchangeRate.Text = FormatNumber(xRate, 6)
+				End If
 			Else
 
                 ' perchè c'è un 6 li fa scrivere solo ad un bancario che deve chiamare il centro contabile della sede HQ
