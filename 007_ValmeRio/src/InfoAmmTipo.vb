@@ -58,6 +58,7 @@ Friend Class InfoAmmTipo
 
         End If
 
+        On Error GoTo ErroreSalvataggio
         ' C_tipo of 0 means a new row is added; any other value updates the row with that id.
         If IsNt(C_tipo) Then
             sql = "select * from tipo_infoamministrative "
@@ -76,6 +77,16 @@ Friend Class InfoAmmTipo
         Close_rrcd()
         On Error Resume Next
         Ridimensiona()
+        Exit Sub
+
+ErroreSalvataggio:
+        Dim ex As Exception = Err.GetException()
+        On Error GoTo -1
+        On Error Resume Next
+        If rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+        Close_rrcd()
+        On Error GoTo 0
+        Throw ex
 
 
     End Sub
