@@ -52,7 +52,7 @@ Public Class Info_amm_Look
                 IdDateEnd.Text = res
                 ' When the start date is later than the end date, focus goes back to the start
                 ' date so the range can be corrected before searching.
-                If (CDate(IdDateStart.Text) > CDate(IdDateEnd.Text)) Then
+                If IsNt(IdDateStart.Text) = False AndAlso (CDate(IdDateStart.Text) > CDate(IdDateEnd.Text)) Then
                     IdDateStart.Focus()
                 Else
                     DCProgetto.Focus()
