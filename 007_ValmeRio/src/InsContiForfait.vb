@@ -316,8 +316,12 @@ Friend Class InsContiForfait
             If Not IsNothing.IsNt(DataGrid1.Rows.Count) Then
                 On Error Resume Next
 
-                C_Riga = DataGrid1.Rows.Item(DataGrid1.CurrentRow.Index).Cells("id").Value
-                quotaForfait.Text = DataGrid1.Rows.Item(DataGrid1.CurrentRow.Index).Cells("quotaForfait").Value
+                For Each Riga As DataGridViewRow In DataGrid1.Rows
+                    If Riga.Cells("idconto").Value = C_Conto Then
+                        C_Riga = Riga.Cells("IdAutonumber").Value
+                        quotaForfait.Text = Riga.Cells("quotaForfait").Value
+                    End If
+                Next
             End If
 
         End If
