@@ -1200,9 +1200,11 @@ L1:     Resume L0
             Exit Sub
         End If
         If eventArgs.KeyCode = Keys.F12 Then
-            ' F12 changes only the template height, which applies to rows created afterwards, for
-            ' example on the next reload.
+            ' F12 puts the height of the rows shown, and of rows created later, back to 19.
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
         Else
 
         End If

@@ -512,6 +512,9 @@ ErrSalvataggio:
         ' F12 restores the row height that ridimensiona sets.
         If eventArgs.KeyCode = System.Windows.Forms.Keys.F12 Then
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
         Else
         End If
 

@@ -284,6 +284,9 @@ AnnullaSalvataggio:
         ' Key code 123 is F12. It restores the row height set after loading.
         If KeyCode = 123 Then
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
         Else
         End If
     End Sub

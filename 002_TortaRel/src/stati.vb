@@ -476,6 +476,9 @@ Friend Class stati
         ' F12 puts the row height back to the 19 set in ridimensiona.
         If eventArgs.KeyCode = System.Windows.Forms.Keys.F12 Then
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
         End If
         
 		

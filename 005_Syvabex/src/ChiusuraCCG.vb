@@ -586,6 +586,9 @@ errori1:
 		PosDgvCCG1 = DataGridCCG.CurrentRow.Index
 		If eventArgs.KeyCode = System.Windows.Forms.Keys.F12 Then
 			DataGridCCG.RowTemplate.Height = 19
+			For Each r As DataGridViewRow In DataGridCCG.Rows
+				r.Height = 19
+			Next
 		Else
 			On Error Resume Next
 			'*********************************************************************************************************************************

@@ -400,8 +400,7 @@ ErroreCopia:
 
 
     ''' <summary>
-    ''' F12 changes only the row template, so the height of 19 applies to rows created afterwards,
-    ''' not to existing ones.
+    ''' F12 puts the height of the rows shown, and of rows created later, back to 19.
     ''' </summary>
     Private Sub DataGrid1_KeyUp(eventSender As Object, eventArgs As KeyEventArgs) Handles DataGrid1.KeyUp
         On Error Resume Next
@@ -409,6 +408,9 @@ ErroreCopia:
             Select Case eventArgs.KeyCode
                 Case Windows.Forms.Keys.F12
                     DataGrid1.RowTemplate.Height = 19
+                    For Each r As DataGridViewRow In DataGrid1.Rows
+                        r.Height = 19
+                    Next
                 Case Else
             End Select
         End If

@@ -439,9 +439,11 @@ L1:
         If DataGrid2 Is Nothing Then Exit Sub
         Select Case KeyCode
             Case System.Windows.Forms.Keys.F12
-                ' RowTemplate only affects rows created afterwards; rows already shown keep their
-                ' height until the grid is reloaded.
+                ' F12 puts the height of the rows shown, and of rows created later, back to 19.
                 DataGrid2.RowTemplate.Height = 19
+                For Each r As DataGridViewRow In DataGrid2.Rows
+                    r.Height = 19
+                Next
                 Exit Sub
             Case Else
         End Select

@@ -485,8 +485,11 @@ Non_trovata:
         On Error Resume Next
         If DataGrid1 Is Nothing Then Exit Sub
         If eventArgs.KeyCode = Keys.F12 Then
-            ' Changes only the template, so only rows created later get height 19.
+            ' Sets the height of the rows shown, and of rows created later, to 19.
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
         Else
         End If
     End Sub

@@ -54,9 +54,11 @@ Partial Friend Class I_Iva_ModificaModifica
         If DataGrid2 Is Nothing Then Exit Sub
 
         If eventArgs.KeyCode = System.Windows.Forms.Keys.F12 Then
-            ' RowTemplate only shapes rows created afterwards; rows already in the grid keep their
-            ' height.
+            ' F12 puts the height of the rows shown, and of rows created later, back to 19.
             DataGrid2.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid2.Rows
+                r.Height = 19
+            Next
         Else
 
         End If

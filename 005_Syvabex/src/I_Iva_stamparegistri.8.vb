@@ -176,9 +176,11 @@ Partial Friend Class I_Iva_stamparegistri
             Exit Sub
         End If
         If KeyCode = System.Windows.Forms.Keys.F12 Then
-            ' RowTemplate applies only to rows added after this point. Rows already in the grid
-            ' keep their height.
+            ' F12 puts the height of the rows shown, and of rows created later, back to 19.
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
         Else
         End If
 

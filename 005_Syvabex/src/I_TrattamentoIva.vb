@@ -421,6 +421,9 @@ chiudi:
         Select Case eventArgs.KeyCode
             Case Keys.F12
                 DataGrid2.RowTemplate.Height = 19
+                For Each r As DataGridViewRow In DataGrid2.Rows
+                    r.Height = 19
+                Next
 
             Case Else
 

@@ -364,6 +364,9 @@ Errore:
         If DataGrid6 Is Nothing = True Then Exit Sub
         If eventArgs.KeyCode = System.Windows.Forms.Keys.F12 Then
             DataGrid6.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid6.Rows
+                r.Height = 19
+            Next
         Else
 
         End If

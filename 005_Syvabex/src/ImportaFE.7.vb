@@ -428,6 +428,9 @@ Errore__:
         If eventArgs.KeyCode = Windows.Forms.Keys.F12 Then
 
             DataGrid4.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid4.Rows
+                r.Height = 19
+            Next
             Exit Sub
         End If
 

@@ -353,6 +353,9 @@ ERR:
 
         If KeyCode = System.Windows.Forms.Keys.F12 Then
             DataGrid6.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid6.Rows
+                r.Height = 19
+            Next
         Else
 
         End If

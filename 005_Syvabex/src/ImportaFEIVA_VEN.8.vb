@@ -71,9 +71,11 @@ Partial Public Class ImportaFEIVA_VEN
 
         If eventArgs.KeyCode = Keys.F12 Then
 
-            ' RowTemplate height applies only to rows created afterwards, not to rows already
-            ' shown.
+            ' F12 puts the height of the rows shown, and of rows created later, back to 19.
             DataGrid4.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid4.Rows
+                r.Height = 19
+            Next
         Else
 
         End If

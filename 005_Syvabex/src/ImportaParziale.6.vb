@@ -352,9 +352,11 @@ Partial Class ImportaParziale
         If DataGrid1 Is Nothing Then Exit Sub
 
         If e.KeyCode = Keys.F12 Then
-            ' RowTemplate.Height affects only rows created after this point; rows already shown
-            ' keep their height.
+            ' F12 puts the height of the rows shown, and of rows created later, back to 19.
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
         End If
         '''''''''''''''''''''''seleziona tutto
         If e.KeyCode = Keys.Z And e.Control Then

@@ -502,8 +502,11 @@ L0:
         If DataGrid2 Is Nothing Then Exit Sub
         If eventArgs.KeyCode = System.Windows.Forms.Keys.F12 Then
 
-            ' RowTemplate affects only rows created after this, not rows already shown.
+            ' F12 puts the height of the rows shown, and of rows created later, back to 19.
             DataGrid2.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid2.Rows
+                r.Height = 19
+            Next
 
         Else
 
@@ -519,6 +522,9 @@ L0:
         If eventArgs.KeyCode = System.Windows.Forms.Keys.F12 Then
 
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
 
         Else
 

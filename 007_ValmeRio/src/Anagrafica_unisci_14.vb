@@ -308,6 +308,9 @@ Errori:
 		If key = 123 Then
 			DataGrid1.RowTemplate.ReadOnly = False
 			DataGrid1.RowTemplate.Height = 19
+			For Each r As DataGridViewRow In DataGrid1.Rows
+				r.Height = 19
+			Next
 			DataGrid1.RowTemplate.ReadOnly = True
 			Exit Sub
 		End If

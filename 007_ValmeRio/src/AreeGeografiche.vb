@@ -485,9 +485,11 @@ Friend Class AreeGeografiche
 
         If eventArgs.KeyCode = System.Windows.Forms.Keys.F12 Then
 
-            ' RowTemplate affects only rows created afterwards, so the new height shows after the
-            ' next reload.
+            ' F12 puts the height of the rows shown, and of rows created later, back to 19.
             DataGridCoord.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGridCoord.Rows
+                r.Height = 19
+            Next
         End If
 
 

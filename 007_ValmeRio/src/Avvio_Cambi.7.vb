@@ -25,9 +25,11 @@ Partial Friend Class Avvio_Cambi
         ' D deletes the current row of the selected table at once, with no confirmation. The grid
         ' is refreshed only when a delete was issued.
         If eventArgs.KeyCode = Keys.F12 Then
-            ' RowTemplate affects only rows created after this point. Existing rows keep their
-            ' height until the grid is reloaded.
+            ' F12 puts the height of the rows shown, and of rows created later, back to 19.
             DataGridCambi.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGridCambi.Rows
+                r.Height = 19
+            Next
 
         ElseIf eventArgs.KeyCode = Keys.D Then
 

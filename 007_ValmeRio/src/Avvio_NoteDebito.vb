@@ -301,6 +301,9 @@ Partial Friend Class Avvio_NoteDebito
         If eventArgs.KeyCode = Keys.F12 Then
             ' F12 sets the template height back to 19, the same value Ridimensiona uses.
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
         Else : End If
     End Sub
 

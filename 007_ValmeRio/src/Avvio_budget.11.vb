@@ -122,9 +122,12 @@ Rivedi:
         If eventArgs.KeyCode = Keys.F12 Then
 
 
-            ' RowTemplate changes only affect rows added after this point.
+            ' F12 puts the height of the rows shown, and of rows created later, back to 19.
             DataGrid1.RowTemplate.ReadOnly = False
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
             DataGrid1.RowTemplate.ReadOnly = True
 
         End If

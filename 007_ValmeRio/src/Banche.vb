@@ -662,9 +662,11 @@ Friend Class Banche
         On Error Resume Next
         If DataGrid1 Is Nothing Then Exit Sub
         If eventArgs.KeyCode = System.Windows.Forms.Keys.F12 Then
-            ' RowTemplate applies only to rows created after the change, so existing rows keep
-            ' their height until the next reload.
+            ' F12 sets the height of the rows shown, and of rows created later, to 18.
             DataGrid1.RowTemplate.Height = 18
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 18
+            Next
         End If
     End Sub
 

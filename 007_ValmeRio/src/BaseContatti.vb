@@ -363,9 +363,11 @@ click_err:
         On Error GoTo resume_no
         If DataGrid2 Is Nothing Then Exit Sub
         If Keycode = 123 Then
-            ' Only the template changes, so rows already shown keep their height until the grid is
-            ' rebound.
+            ' F12 puts the height of the rows shown, and of rows created later, back to 19.
             DataGrid2.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid2.Rows
+                r.Height = 19
+            Next
         End If
 resume_no:
     End Sub

@@ -226,9 +226,11 @@ Partial Class BustePagaHQ
         If DGBustaPaga Is Nothing Then Exit Sub
 
         If eventArgs.KeyCode = Keys.F12 Then
-            ' RowTemplate height only applies to rows created afterwards. Rows already shown keep
-            ' their height.
+            ' F12 puts the height of the rows shown, and of rows created later, back to 19.
             DGBustaPaga.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DGBustaPaga.Rows
+                r.Height = 19
+            Next
         Else
 
         End If

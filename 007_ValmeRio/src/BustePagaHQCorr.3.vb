@@ -252,8 +252,11 @@ Partial Friend Class BustePagaHQCorr
         End If
 
         If eventArgs.KeyCode = Keys.F12 Then
-			' Only rows created after this take the new height.
+			' The rows shown, and rows created after this, take the new height.
 			DGBustaPaga.RowTemplate.Height = 19
+			For Each r As DataGridViewRow In DGBustaPaga.Rows
+				r.Height = 19
+			Next
 		Else
 		End If
 	End Sub

@@ -908,8 +908,11 @@ DimErr:
 
         If DataGrid1 Is Nothing Then Exit Sub
         If eventArgs.KeyCode = Keys.F12 Then
-            ' The new height applies to rows created by the next reload.
+            ' The new height applies to the rows shown and to rows created later.
             DataGrid1.RowTemplate.Height = 18
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 18
+            Next
         ElseIf eventArgs.KeyCode = Keys.F10 Then
             N_transizione = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("numerotransazione").Value
             Sede_Passaggio = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("idsede").Value

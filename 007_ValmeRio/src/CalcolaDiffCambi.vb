@@ -671,6 +671,9 @@ Avanti:
 		If KeyCode = System.Windows.Forms.Keys.F12 Then
 			' F12 restores the row height set in DCRidimensiona.
 			DCDataGrid1.RowTemplate.Height = 19
+			For Each r As DataGridViewRow In DCDataGrid1.Rows
+				r.Height = 19
+			Next
 			Exit Sub
 		End If
 	End Sub

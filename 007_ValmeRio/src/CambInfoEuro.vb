@@ -405,6 +405,9 @@ Private Sub DataGrid1_KeyUp(eventSender As Object, eventArgs As KeyEventArgs) Ha
     If DataGrid1 Is Nothing Then Exit Sub
     If eventArgs.KeyCode = Windows.Forms.Keys.F12 Then
         DataGrid1.RowTemplate.Height = 19
+        For Each r As DataGridViewRow In DataGrid1.Rows
+            r.Height = 19
+        Next
 
     Else
 

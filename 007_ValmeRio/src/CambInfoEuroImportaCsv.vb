@@ -421,9 +421,11 @@ Errore:
 		If DataGrid1 Is Nothing Then Exit Sub
 		Select Case eventArgs.KeyCode
 			Case System.Windows.Forms.Keys.F12
-				' RowTemplate applies only to rows created after this change, so rows already
-				' shown keep their height.
+				' F12 puts the height of the rows shown, and of rows created later, back to 19.
 				DataGrid1.RowTemplate.Height = 19
+				For Each r As DataGridViewRow In DataGrid1.Rows
+					r.Height = 19
+				Next
 			Case Else
 		End Select
 	End Sub

@@ -435,6 +435,9 @@ Class CambInfoEuroInterroga
         If DataGridCambi Is Nothing Then Exit Sub
         If eventArgs.KeyCode = Keys.F12 Then
             DataGridCambi.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGridCambi.Rows
+                r.Height = 19
+            Next
         ElseIf eventArgs.KeyCode = Keys.D Then
 
             ' Pressing D deletes the current row from the database at once, with no confirmation,

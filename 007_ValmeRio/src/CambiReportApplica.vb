@@ -1097,6 +1097,9 @@ Public Class CambiReportApplica
 
 		If eventArgs.KeyCode = System.Windows.Forms.Keys.F12 Then 'rimette a 19 la riga
 			DataGridCambi.RowTemplate.Height = 19
+			For Each r As DataGridViewRow In DataGridCambi.Rows
+				r.Height = 19
+			Next
 			Exit Sub
 		End If
 		If eventArgs.KeyCode = System.Windows.Forms.Keys.OemOpenBrackets Then 'comando

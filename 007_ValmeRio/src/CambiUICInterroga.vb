@@ -424,9 +424,12 @@ Friend Class CambiUICInterroga
         If DataGrid1 Is Nothing Then
             Exit Sub
         End If
-        ' KeyCode 123 is F12. Changing RowTemplate affects only rows created by a later reload.
+        ' KeyCode 123 is F12. It sets the rows shown, and rows created later, to height 19.
         If eventArgs.KeyCode = 123 Then
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
         ElseIf eventArgs.KeyCode = 68 Then
             If Not IsNt(DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("idautonumber").Value) Then
                 dataid = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("idautonumber").Value

@@ -802,6 +802,9 @@ SaltaVal:
         Select Case eventArgs.KeyCode
             Case System.Windows.Forms.Keys.F12
                 DataGrid1.RowTemplate.Height = 19
+                For Each r As DataGridViewRow In DataGrid1.Rows
+                    r.Height = 19
+                Next
 
         End Select
 

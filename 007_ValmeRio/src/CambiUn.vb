@@ -470,6 +470,9 @@ Friend Class CambiUn
         If eventArgs.KeyCode = System.Windows.Forms.Keys.F12 Then 'generale
 
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
             Exit Sub
 
         Else

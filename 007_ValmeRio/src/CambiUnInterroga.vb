@@ -387,6 +387,9 @@ Friend Class CambiUnInterroga
         If eventArgs.KeyCode = Keys.F12 Then
 
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
 
         ElseIf eventArgs.KeyCode = Keys.D Then
             If Not IsNt(DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("ID").Value) Then

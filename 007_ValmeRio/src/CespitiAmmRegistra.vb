@@ -781,9 +781,12 @@ Partial Friend Class CespitiAmmRegistra
 
 
         Select Case eventArgs.KeyCode
-            ' F12 only changes the template used for rows created later.
+            ' F12 puts the height of the rows shown, and of rows created later, back to 19.
             Case System.Windows.Forms.Keys.F12
                 DataGrid1.RowTemplate.Height = 19
+                For Each r As DataGridViewRow In DataGrid1.Rows
+                    r.Height = 19
+                Next
             Case Else
                 On Error Resume Next
                 If IsNt(DataGrid1.Rows.Count) Then

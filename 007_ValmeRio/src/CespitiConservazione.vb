@@ -247,6 +247,9 @@ Friend Class CespitiConservazione
         If e.KeyCode = Keys.F12 Then
             ' F12 puts the row height back to the 19 that Ridimensiona sets.
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
         Else
 
         End If

@@ -438,9 +438,11 @@ errori:
         End If
         Select Case eventArgs.KeyCode
             Case Windows.Forms.Keys.F12
-                ' RowTemplate only applies to rows created afterwards, so existing rows keep their
-                ' height until the next refresh.
+                ' F12 puts the height of the rows shown, and of rows created later, back to 19.
                 DataGrid1.RowTemplate.Height = 19
+                For Each r As DataGridViewRow In DataGrid1.Rows
+                    r.Height = 19
+                Next
             Case Else
         End Select
     End Sub

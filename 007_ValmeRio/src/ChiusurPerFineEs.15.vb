@@ -13,9 +13,11 @@ Partial Friend Class ChiusurPerFineEs
 
 
         If eventArgs.KeyCode = Keys.F12 Then
-            ' RowTemplate applies only to rows created after this, so rows already shown keep
-            ' their height.
+            ' F12 puts the height of the rows shown, and of rows created later, back to 19.
             DataGridDif2.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGridDif2.Rows
+                r.Height = 19
+            Next
             Exit Sub
         End If
 

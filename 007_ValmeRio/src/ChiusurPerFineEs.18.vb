@@ -344,9 +344,11 @@ L0:
         PosStart1GV = DataGridGV.FirstDisplayedScrollingRowIndex
         PosDgv1GV = DataGridGV.CurrentRow.Index
         If eventArgs.KeyCode = Keys.F12 Then
-            ' RowTemplate only affects rows created after this point, such as those from the next
-            ' reload.
+            ' F12 puts the height of the rows shown, and of rows created later, back to 19.
             DataGridGV.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGridGV.Rows
+                r.Height = 19
+            Next
         Else
             On Error Resume Next
             If (IsNothing.IsNt(DataGridGV.Rows.Count)) Then Exit Sub

@@ -255,9 +255,11 @@ salta:
         PosDgv1 = DataGridC_Trasf.CurrentRow.Index
 
         If eventArgs.KeyCode = Keys.F12 Then
-            ' RowTemplate.Height applies only to rows created afterwards; existing rows keep their
-            ' height.
+            ' F12 puts the height of the rows shown, and of rows created later, back to 19.
             DataGridC_Trasf.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGridC_Trasf.Rows
+                r.Height = 19
+            Next
             Exit Sub
         End If
 

@@ -48,9 +48,11 @@ Partial Friend Class ChiusurPerFineEs
         PosStartCPO1 = DataGridCPO.FirstDisplayedScrollingRowIndex
         PosDgvCPO1 = DataGridCPO.CurrentRow.Index
         If eventArgs.KeyCode = System.Windows.Forms.Keys.F12 Then
-            ' RowTemplate.Height applies only to rows created after this point; rows already shown
-            ' keep their height.
+            ' F12 puts the height of the rows shown, and of rows created later, back to 19.
             DataGridCPO.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGridCPO.Rows
+                r.Height = 19
+            Next
         Else
             On Error Resume Next
             If IsNt(DataGridCPO.Rows.Count) Then Exit Sub

@@ -271,9 +271,12 @@ Partial Class ChiusurPerFineEs
         If IsNt(DataGridCheckF.Rows.Count) Then Exit Sub
         PosStartCF1 = DataGridCheckF.FirstDisplayedScrollingRowIndex
         PosDgvCF1 = DataGridCheckF.CurrentRow.Index
-        ' F12 changes only the row template height, so rows that already exist keep their height.
+        ' F12 puts the height of the rows shown, and of rows created later, back to 19.
         If e.KeyCode = System.Windows.Forms.Keys.F12 Then
             DataGridCheckF.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGridCheckF.Rows
+                r.Height = 19
+            Next
             Exit Sub
         End If
         On Error Resume Next

@@ -11,10 +11,13 @@ Partial Friend Class ChiusurPerFineEs
         End If
         PosStart1RR = DataGridRisc.FirstDisplayedScrollingRowIndex
         PosDRR1RR = DataGridRisc.CurrentRow.Index
-        ' Key code 123 is F12. It only changes the row template height and skips the flag
-        ' shortcuts.
+        ' Key code 123 is F12. It only puts the height of the rows shown, and of rows created later,
+        ' back to 19 and skips the flag shortcuts.
         If eventArgs.KeyCode = 123 Then
             DataGridRisc.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGridRisc.Rows
+                r.Height = 19
+            Next
 
         Else
             On Error Resume Next

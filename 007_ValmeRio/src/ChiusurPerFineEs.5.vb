@@ -217,8 +217,11 @@ L0:
         PosStartCCG1 = DataGridCCG.FirstDisplayedScrollingRowIndex
         PosDgvCCG1 = DataGridCCG.CurrentRow.Index
         If eventArgs.KeyCode = System.Windows.Forms.Keys.F12 Then
-            ' RowTemplate affects only rows created after this point, not rows already shown.
+            ' F12 puts the height of the rows shown, and of rows created later, back to 19.
             DataGridCCG.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGridCCG.Rows
+                r.Height = 19
+            Next
         Else
             On Error Resume Next
             If IsNt(DataGridCCG.Rows.Count) Then Exit Sub

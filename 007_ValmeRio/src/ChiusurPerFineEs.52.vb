@@ -15,9 +15,11 @@ Partial Class ChiusurPerFineEs
 
         If eventArgs.KeyCode = Keys.F12 Then
 
-            ' RowTemplate affects only rows created after this point; rows already shown keep
-            ' their height.
+            ' F12 puts the height of the rows shown, and of rows created later, back to 19.
             DataGridDiffC.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGridDiffC.Rows
+                r.Height = 19
+            Next
 
             Exit Sub
 

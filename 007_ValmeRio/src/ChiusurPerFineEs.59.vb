@@ -341,9 +341,11 @@ errore:
         PosDgvCaONG = DataGridCaOng.CurrentRow.Index
 
         If e.KeyCode = Keys.F12 Then
-            ' RowTemplate only affects rows created afterwards, so the new height shows after the
-            ' next reload.
+            ' F12 puts the height of the rows shown, and of rows created later, back to 19.
             DataGridCaOng.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGridCaOng.Rows
+                r.Height = 19
+            Next
 
             Exit Sub
 

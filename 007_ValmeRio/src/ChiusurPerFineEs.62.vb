@@ -20,6 +20,9 @@ Partial Friend Class ChiusurPerFineEs
 
         If e.KeyCode = Keys.F12 Then
             DataGrGaOng1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrGaOng1.Rows
+                r.Height = 19
+            Next
 
         Else
             On Error Resume Next

@@ -297,9 +297,11 @@ errore:
         PosDgvEvdarex = DataGridChiusuraEvdarex.CurrentRow.Index
 
         If eventArgs.KeyCode = System.Windows.Forms.Keys.F12 Then
-            ' RowTemplate affects only rows created afterwards, so existing rows keep their height
-            ' until the grid is reloaded.
+            ' F12 sets the height of the rows shown, and of rows created later, to 18.
             DataGridChiusuraEvdarex.RowTemplate.Height = 18
+            For Each r As DataGridViewRow In DataGridChiusuraEvdarex.Rows
+                r.Height = 18
+            Next
         Else
             On Error Resume Next
             If IsNt(DataGridChiusuraEvdarex.Rows.Count) Then Exit Sub

@@ -96,10 +96,13 @@ Partial Friend Class ChiusurPerFineEs
         PosDgv1 = 0
         PosDgv1 = DataGrid1.CurrentRow.Index
 
-        ' F12 sets the row height for new rows. Ctrl+[ or F3 shows the help text, because And
-        ' binds tighter than Or, so F3 works without Ctrl.
+        ' F12 sets the row height for shown and new rows. Ctrl+[ or F3 shows the help text, because
+        ' And binds tighter than Or, so F3 works without Ctrl.
         If eventArgs.KeyCode = System.Windows.Forms.Keys.F12 Then
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
 
         ElseIf eventArgs.Control And eventArgs.KeyCode = System.Windows.Forms.Keys.OemOpenBrackets Or eventArgs.KeyCode = System.Windows.Forms.Keys.F3 Then
             MsgBox(S_Info_DblClick() + vbCrLf + S_InfoCtrlZ_SelectAll() + vbCrLf + S_InfoCtrlX_UnSelectAll())
@@ -211,6 +214,9 @@ Partial Friend Class ChiusurPerFineEs
         If DCDataGrid1 Is Nothing Then Exit Sub
         If eventArgs.KeyCode = System.Windows.Forms.Keys.F12 Then
             DCDataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DCDataGrid1.Rows
+                r.Height = 19
+            Next
         End If
 
 

@@ -521,10 +521,12 @@ Partial Friend Class ChiusurPerFineEs
         PosDgv1 = DGADataGrid1.CurrentRow.Index
 
 
-        ' RowTemplate height applies only to rows created afterwards, such as those of the next
-        ' rebuild.
+        ' F12 puts the height of the rows shown, and of rows created later, back to 19.
         If eventArgs.KeyCode = Keys.F12 Then
             DGADataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DGADataGrid1.Rows
+                r.Height = 19
+            Next
             Exit Sub
         End If
 

@@ -413,6 +413,9 @@ errore:
 
         If eventArgs.KeyCode = Windows.Forms.Keys.F12 Then
             DataGridGV.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGridGV.Rows
+                r.Height = 19
+            Next
 
         Else
 

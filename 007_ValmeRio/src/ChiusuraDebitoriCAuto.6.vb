@@ -9,9 +9,11 @@ Partial Friend Class ChiusuraDebitoriCAuto
         PosStart1 = DataGrid1.FirstDisplayedScrollingRowIndex
         PosDgv1 = DataGrid1.CurrentRow.Index
         If eventArgs.KeyCode = System.Windows.Forms.Keys.F12 Then
-            ' A template height applies only to rows created after it changes. Rows already shown
-            ' keep their height.
+            ' F12 puts the height of the rows shown, and of rows created later, back to 19.
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
         Else
             ' Ctrl+C returns early so copying from the grid is never taken for a shortcut.
             If eventArgs.KeyCode = System.Windows.Forms.Keys.C And eventArgs.Control Then

@@ -707,9 +707,12 @@ Errore:
             Exit Sub
         End If
 
-        ' F12 only resets the template height, which applies to rows created afterwards.
+        ' F12 puts the height of the rows shown, and of rows created later, back to 19.
         If eventArgs.KeyCode = Keys.F12 Then
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
             Exit Sub
         End If
 

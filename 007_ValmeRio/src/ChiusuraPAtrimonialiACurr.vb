@@ -411,9 +411,11 @@ Partial Friend Class ChiusuraPAtrimonialiACurr
 
         If KeyCode = System.Windows.Forms.Keys.F12 Then
 
-            ' Only the template changes, so only rows created by a later reload get the new
-            ' height.
+            ' F12 puts the height of the rows shown, and of rows created later, back to 19.
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
 
         Else
 

@@ -46,9 +46,11 @@ Partial Friend Class ChiusuraPAtrimonialiaOng
         PosDgvCPO1 = DataGridCPO.CurrentRow.Index
 
         If eventArgs.KeyCode = Keys.F12 Then
-            ' RowTemplate applies only to rows created after this change. Rows already in the grid
-            ' keep their height until it is refilled.
+            ' F12 puts the height of the rows shown, and of rows created later, back to 19.
             DataGridCPO.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGridCPO.Rows
+                r.Height = 19
+            Next
             Exit Sub
         End If
 

@@ -121,6 +121,9 @@ Partial Friend Class ChiusuraPatrimoniali
         PosDgv1 = DataGrid1.CurrentRow.Index
         If eventArgs.KeyCode = Keys.F12 Then
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
             Exit Sub
         End If
         On Error Resume Next

@@ -283,9 +283,12 @@ Partial Friend Class ChiusuraPatrimoniali
             Exit Sub
         End If
 
-        ' RowTemplate only affects rows created afterwards. Existing rows keep their height.
+        ' F12 puts the height of the rows shown, and of rows created later, back to 19.
         If KeyCode = System.Windows.Forms.Keys.F12 Then
             DataGrid2.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid2.Rows
+                r.Height = 19
+            Next
         End If
     End Sub
     Private Sub DataGrid1_CellClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGrid1.CellClick

@@ -560,6 +560,9 @@ Salta:      If Convert.ToDouble(PosizioneBarra) + PassiBarra < ProgressBar1.Maxi
         PosDgv1 = DGADataGrid1.CurrentRow.Index
         If eventArgs.KeyCode = Keys.F12 Then
             DGADataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DGADataGrid1.Rows
+                r.Height = 19
+            Next
 
         Else
 

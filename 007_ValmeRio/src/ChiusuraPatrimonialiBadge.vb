@@ -893,6 +893,9 @@ Friend Class ChiusuraPatrimonialiBadge
         If eventArgs.KeyCode = Windows.Forms.Keys.F12 Then
             ' Imposto altezza riga
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
             Exit Sub
         End If
 

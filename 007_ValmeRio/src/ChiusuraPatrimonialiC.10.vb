@@ -417,8 +417,11 @@ Partial Class ChiusuraPatrimonialiC
         End If
         Select Case eventArgs.KeyCode
             Case System.Windows.Forms.Keys.F12
-                ' F12 changes the row template height, which applies to rows created afterwards.
+                ' F12 puts the height of the rows shown, and of rows created later, back to 19.
                 DataGrid2.RowTemplate.Height = 19
+                For Each r As DataGridViewRow In DataGrid2.Rows
+                    r.Height = 19
+                Next
 
             Case Else
 

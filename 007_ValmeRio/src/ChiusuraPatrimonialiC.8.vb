@@ -440,9 +440,11 @@ Partial Friend Class ChiusuraPatrimonialiC
         PosStart1 = DataGrid1.FirstDisplayedScrollingRowIndex
         PosDgv1 = DataGrid1.CurrentRow.Index
         If eventArgs.KeyCode = System.Windows.Forms.Keys.F12 Then
-            ' RowTemplate only affects rows created after this point. Rows already in the grid
-            ' keep their height.
+            ' F12 puts the height of the rows shown, and of rows created later, back to 19.
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
         End If
     End Sub
     Private Sub Datareg_Enter(eventSender As Object, eventArgs As EventArgs) Handles DataReg.Enter

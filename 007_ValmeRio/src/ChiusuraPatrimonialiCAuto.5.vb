@@ -11,9 +11,12 @@ Partial Friend Class ChiusuraPatrimonialiCAuto
         PosStart1 = DataGrid1.FirstDisplayedScrollingRowIndex
 		PosDgv1 = DataGrid1.CurrentRow.Index
 		If eventArgs.KeyCode = System.Windows.Forms.Keys.F12 Then
-			' The row template height applies only to rows created after this. F12 ends the
+			' The height applies to the rows shown and to rows created after this. F12 ends the
 			' handler without touching Spunta.
 			DataGrid1.RowTemplate.Height = 19
+			For Each r As DataGridViewRow In DataGrid1.Rows
+				r.Height = 19
+			Next
 			Exit Sub
 		End If
 		On Error Resume Next

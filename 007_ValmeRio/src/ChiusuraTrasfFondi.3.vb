@@ -403,6 +403,9 @@ EsciSubito:
         PosDgv1 = DataGridC_Trasf.CurrentRow.Index
         If KeyCode = System.Windows.Forms.Keys.F12 Then
             DataGridC_Trasf.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGridC_Trasf.Rows
+                r.Height = 19
+            Next
             Exit Sub
         End If
 

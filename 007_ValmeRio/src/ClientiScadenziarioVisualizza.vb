@@ -105,6 +105,9 @@ PROC_ERR:
 
             Case System.Windows.Forms.Keys.F12
                 DataGrid1.RowTemplate.Height = 19
+                For Each r As DataGridViewRow In DataGrid1.Rows
+                    r.Height = 19
+                Next
             Case Else
         End Select
 

@@ -327,6 +327,9 @@ errorHandler:
 		If eventArgs.KeyCode = System.Windows.Forms.Keys.F12 Then
 
 			DataGrid2.RowTemplate.Height = 19
+			For Each r As DataGridViewRow In DataGrid2.Rows
+				r.Height = 19
+			Next
 		Else
 
 		End If

@@ -1191,9 +1191,11 @@ Partial Friend Class ControlloProceduraAcquisto
 			Exit Sub
 		End If
 		If eventArgs.KeyCode = Keys.F12 Then
-			' RowTemplate height applies only to rows created after this, not to rows already
-			' shown.
+			' F12 puts the height of the rows shown, and of rows created later, back to 19.
 			DataGrid1.RowTemplate.Height = 19
+			For Each r As DataGridViewRow In DataGrid1.Rows
+				r.Height = 19
+			Next
 
 		End If
 	End Sub

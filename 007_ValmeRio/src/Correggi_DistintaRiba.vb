@@ -1709,6 +1709,9 @@ EventExitSub:
 
             If .KeyCode = Keys.F12 Then
                 DataGrid2.RowTemplate.Height = 19
+                For Each r As DataGridViewRow In DataGrid2.Rows
+                    r.Height = 19
+                Next
             Else
 
             End If

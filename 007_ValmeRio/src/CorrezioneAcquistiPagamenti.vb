@@ -249,6 +249,9 @@ Friend Class CorrezioneAcquistiPagamenti
 
         If eventArgs.KeyCode = Keys.F12 Then
             DataGrid2.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid2.Rows
+                r.Height = 19
+            Next
         Else
 
         End If

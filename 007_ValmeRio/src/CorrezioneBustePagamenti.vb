@@ -1139,6 +1139,9 @@ Uscita:
         If DataGrid2 Is Nothing Then Exit Sub
         If eventArgs.KeyCode = Keys.F12 Then
             DataGrid2.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid2.Rows
+                r.Height = 19
+            Next
         End If
 
     End Sub

@@ -103,8 +103,11 @@ Avanti:
         If DataGrid1 Is Nothing Then Exit Sub
         If (eventArgs.KeyCode = System.Windows.Forms.Keys.F12) Then
 
-            ' RowTemplate affects only rows added afterwards, not rows already shown.
+            ' F12 puts the height of the rows shown, and of rows created later, back to 19.
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
         Else
         End If
 
@@ -115,6 +118,9 @@ Avanti:
         If DataGrid2 Is Nothing Then Exit Sub
         If (eventArgs.KeyCode = System.Windows.Forms.Keys.F12) Then
             DataGrid2.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid2.Rows
+                r.Height = 19
+            Next
         Else
         End If
 

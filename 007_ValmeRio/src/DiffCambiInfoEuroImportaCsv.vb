@@ -491,8 +491,11 @@ Errato:
         End If
 
         If eventArgs.KeyCode = Keys.F12 Then
-            ' F12 resets only the template height, which applies to rows created afterwards.
+            ' F12 puts the height of the rows shown, and of rows created later, back to 19.
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
         Else
         End If
 

@@ -207,9 +207,11 @@ Cancella:
 		PosDgv1 = DataGrid1.CurrentRow.Index
 		
 		If eventArgs.KeyCode = System.Windows.Forms.Keys.F12 Then
-			' RowTemplate only shapes rows created afterwards, so existing rows keep their height
-			' until the grid is reloaded.
+			' F12 puts the height of the rows shown, and of rows created later, back to 19.
 			DataGrid1.RowTemplate.Height = 19
+			For Each r As DataGridViewRow In DataGrid1.Rows
+				r.Height = 19
+			Next
 			Exit Sub
 		End If
 		' And binds tighter than Or, so this fires on Ctrl+[ or on F3 alone.

@@ -154,8 +154,11 @@ errori3:
         On Error Resume Next
         If DCDataGrid1 Is Nothing Then Exit Sub
         If e.KeyCode = Keys.F12 Then
-            ' The template height applies to rows created after this, not to rows already shown.
+            ' F12 puts the height of the rows shown, and of rows created later, back to 19.
             DCDataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DCDataGrid1.Rows
+                r.Height = 19
+            Next
         Else
         End If
 

@@ -13,7 +13,13 @@ Partial Class DifferenzeCambiRegistra
         PosDgv1 = DGADataGrid1.CurrentRow.Index
 
         ' F12 only resets the row height and returns before any other shortcut is checked.
-        If eventArgs.KeyCode = System.Windows.Forms.Keys.F12 Then DGADataGrid1.RowTemplate.Height = 19 : Exit Sub
+        If eventArgs.KeyCode = System.Windows.Forms.Keys.F12 Then
+            DGADataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DGADataGrid1.Rows
+                r.Height = 19
+            Next
+            Exit Sub
+        End If
         On Error Resume Next
         If IsNt(DGADataGrid1.Rows.Count) Then Exit Sub
         PosStart1 = DGADataGrid1.FirstDisplayedScrollingRowIndex()

@@ -392,9 +392,12 @@ fine:
 		On Error Resume Next
 		If DataGrid1 Is Nothing Then Exit Sub
 
-		' 123 is Keys.F12. The row height change affects only rows created afterwards.
+		' 123 is Keys.F12. The row height change affects the rows shown and rows created later.
 		If KeyCode = 123 Then
 			DataGrid1.RowTemplate.Height = 19
+			For Each r As DataGridViewRow In DataGrid1.Rows
+				r.Height = 19
+			Next
 		Else
 
 		End If

@@ -1478,6 +1478,9 @@ L0:
 
         If KeyCode = System.Windows.Forms.Keys.F12 Then
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
         End If
     End Sub
 
@@ -1489,6 +1492,9 @@ L0:
 
         If KeyCode = System.Windows.Forms.Keys.F12 Then
             DataGrid2.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid2.Rows
+                r.Height = 19
+            Next
         End If
     End Sub
 

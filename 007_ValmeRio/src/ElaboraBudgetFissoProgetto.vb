@@ -1055,9 +1055,11 @@ L0:
 
     Select Case eventArgs.KeyCode
       Case System.Windows.Forms.Keys.F12
-        ' RowTemplate only shapes rows created afterwards, so the new height shows after the next
-        ' reload.
+        ' F12 puts the height of the rows shown, and of rows created later, back to 19.
         DataGrid1.RowTemplate.Height = 19
+        For Each r As DataGridViewRow In DataGrid1.Rows
+            r.Height = 19
+        Next
       Case Else
     End Select
   End Sub
@@ -1069,6 +1071,9 @@ L0:
     Select Case eventArgs.KeyCode
       Case System.Windows.Forms.Keys.F12
         DataGrid2.RowTemplate.Height = 19
+        For Each r As DataGridViewRow In DataGrid2.Rows
+            r.Height = 19
+        Next
       Case Else
     End Select
   End Sub

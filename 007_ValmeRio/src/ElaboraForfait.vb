@@ -2141,6 +2141,9 @@ ErrorProcess:
         If eventArgs.KeyCode = System.Windows.Forms.Keys.F12 Then
 
             DataGrid2.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid2.Rows
+                r.Height = 19
+            Next
 
         Else
 
@@ -2190,6 +2193,9 @@ ErrorProcess:
         If eventArgs.KeyCode = System.Windows.Forms.Keys.F12 Then
 
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
 
         Else
 

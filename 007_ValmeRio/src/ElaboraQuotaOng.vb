@@ -467,9 +467,12 @@ L0:
 
         If DataGrid1 Is Nothing Then Exit Sub
 
-        ' F12 resets the template height, which affects only rows created afterwards.
+        ' F12 puts the height of the rows shown, and of rows created later, back to 19.
         If eventArgs.KeyCode = Keys.F12 Then
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
 
         End If
 

@@ -365,9 +365,11 @@ Partial Class Elenco_ContiBadge
         On Error Resume Next
         If DataGrid2 Is Nothing Then Exit Sub
         If eventArgs.KeyCode = System.Windows.Forms.Keys.F12 Then
-            ' RowTemplate height only applies to rows created after this, so existing rows keep
-            ' their height until the next refresh.
+            ' F12 puts the height of the rows shown, and of rows created later, back to 19.
             DataGrid2.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid2.Rows
+                r.Height = 19
+            Next
         End If
 
 

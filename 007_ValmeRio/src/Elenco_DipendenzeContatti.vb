@@ -458,6 +458,9 @@ Friend Class Elenco_DipendenzeContatti
         ' record for the selected row and hides this form.
         If eventArgs.KeyCode = 123 Then
             DataGrid2.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid2.Rows
+                r.Height = 19
+            Next
         ElseIf eventArgs.KeyCode = 121 Then
             Id_Fornitore = DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("IdContatto").Value
             TreatForms.LoadForm("anagrafica", True)

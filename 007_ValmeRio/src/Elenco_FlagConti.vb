@@ -213,9 +213,12 @@ Friend Class Elenco_FlagConti
         ' and Alt gives 4.
         Dim Shift As Integer = eventArgs.KeyData \ &H10000
 
-        ' The height applies only to rows the grid creates afterwards.
+        ' The height applies to the rows shown and to rows the grid creates afterwards.
         If KeyCode = System.Windows.Forms.Keys.F12 Then
             DataGrid2.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid2.Rows
+                r.Height = 19
+            Next
         Else
         End If
     End Sub

@@ -628,6 +628,9 @@ errgr:
 		If DataGrid1 Is Nothing Then Exit Sub
 		If eventArgs.KeyCode = System.Windows.Forms.Keys.F12 Then
 			DataGrid1.RowTemplate.Height = 19
+			For Each r As DataGridViewRow In DataGrid1.Rows
+				r.Height = 19
+			Next
 		Else
 		End If
 	End Sub
@@ -637,6 +640,9 @@ errgr:
 		If DataGrid2 Is Nothing Then Exit Sub
 		If eventArgs.KeyCode = System.Windows.Forms.Keys.F12 Then
 			DataGrid2.RowTemplate.Height = 19
+			For Each r As DataGridViewRow In DataGrid2.Rows
+				r.Height = 19
+			Next
 		Else
 		End If
 	End Sub

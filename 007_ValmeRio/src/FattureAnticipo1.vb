@@ -363,6 +363,9 @@ Friend Class FattureAnticipo1
            If eventArgs.KeyCode = Keys.F12 Then
                DataGridViewAutoFilterColumnHeaderCell.RemoveFilter(DataGrid1)
                DataGrid1.RowTemplate.Height = 19
+               For Each r As DataGridViewRow In DataGrid1.Rows
+                   r.Height = 19
+               Next
 
            Else
                If IsNothing.IsNt((DataGrid1.Rows.Count)) Then Exit Sub

@@ -174,6 +174,9 @@ Friend Class Find_error_badge
             ' F12 clears every column filter set by DataGridViewAutoFilterColumnHeaderCell.
             DataGridViewAutoFilterColumnHeaderCell.RemoveFilter(DataGrid1)
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
 
         Else
 

@@ -165,6 +165,9 @@ Friend Class FrmCercaErroriClienti
         If DataGrid3 Is Nothing Then Exit Sub
         If eventArgs.KeyCode = Keys.F12 Then
             DataGrid3.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid3.Rows
+                r.Height = 19
+            Next
 
         Else
         End If

@@ -235,8 +235,11 @@ e:
         If eventArgs.KeyCode = System.Windows.Forms.Keys.F12 Then
 
 
-            ' RowTemplate only affects rows created afterwards, not rows already shown.
+            ' F12 puts the height of the rows shown, and of rows created later, back to 19.
             DataGrid3.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid3.Rows
+                r.Height = 19
+            Next
 
         Else
         End If

@@ -934,9 +934,11 @@ EventExitSub:
 		On Error Resume Next
 		If DataGrid2 Is Nothing Then Exit Sub
 		If eventArgs.KeyCode = Keys.F12 Then
-			' RowTemplate only shapes rows created afterwards, so the height takes effect on the
-			' next reload.
+			' F12 puts the height of the rows shown, and of rows created later, back to 19.
 			DataGrid2.RowTemplate.Height = 19
+			For Each r As DataGridViewRow In DataGrid2.Rows
+				r.Height = 19
+			Next
 		End If
 	End Sub
 	Private Sub TraduciFormFrmClientiCreditiRate()

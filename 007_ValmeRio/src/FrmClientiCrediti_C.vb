@@ -473,6 +473,9 @@ EventExitSub:
         If (DataGrid3 Is Nothing) = True Then Exit Sub
         If eventArgs.KeyCode = Keys.F12 Then
             DataGrid3.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid3.Rows
+                r.Height = 19
+            Next
         Else
         End If
     End Sub

@@ -679,6 +679,9 @@ Salta:
         Select Case eventArgs.KeyCode
             Case System.Windows.Forms.Keys.F12
                 DataGrid2.RowTemplate.Height = 19
+                For Each r As DataGridViewRow In DataGrid2.Rows
+                    r.Height = 19
+                Next
         End Select
     End Sub
 

@@ -147,6 +147,9 @@ Partial Friend Class FrmNoteDiDebito
         'espande la dimensione delle righe del foglio per far vedere tutto
         If eventArgs.KeyCode = Keys.F12 Then
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
         Else
 
         End If

@@ -932,9 +932,11 @@ Friend Class FrmScadenziarioManualeCliente
 
             If eventArgs.KeyCode = Keys.F12 Then
 
-                ' RowTemplate applies only to rows created afterwards; rows already in the grid
-                ' keep their height.
+                ' F12 puts the height of the rows shown, and of rows created later, back to 19.
                 DataGrid2.RowTemplate.Height = 19
+                For Each r As DataGridViewRow In DataGrid2.Rows
+                    r.Height = 19
+                Next
 
 
             Else

@@ -142,6 +142,9 @@ EnterLoc:
 
         If eventArgs.KeyCode = Keys.F12 Then
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
         Else
 
         End If

@@ -953,9 +953,11 @@ L1:         MsgBox(Err.Description)
            If DataGridCoord Is Nothing Then Exit Sub
 
            If e.KeyCode = System.Windows.Forms.Keys.F12 Then
-               ' RowTemplate only shapes rows created later, so the height shows after the next
-               ' rebind.
+               ' F12 puts the height of the rows shown, and of rows created later, back to 19.
                DataGridCoord.RowTemplate.Height = 19
+               For Each r As DataGridViewRow In DataGridCoord.Rows
+                   r.Height = 19
+               Next
            Else
                ' D deletes the selected AreeGeografiche row by idautonumber at once, with no
                ' confirmation, and then reloads the grid.

@@ -158,9 +158,11 @@ Friend Class Frm_funzione
 
         If e.KeyCode = Keys.F12 Then
 
-            ' RowTemplate affects only rows created afterwards. Rows already shown keep their
-            ' height.
+            ' F12 puts the height of the rows shown, and of rows created later, back to 19.
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
 
         End If
 

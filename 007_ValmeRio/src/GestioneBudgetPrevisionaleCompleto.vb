@@ -1385,9 +1385,11 @@ Ok2:
         If DataGrid2 Is Nothing Then Exit Sub
         If eventArgs.KeyCode = System.Windows.Forms.Keys.F12 Then
 
-            ' Only rows created after this get the new template height; rows already shown keep
-            ' theirs.
+            ' F12 puts the height of the rows shown, and of rows created later, back to 19.
             DataGrid2.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid2.Rows
+                r.Height = 19
+            Next
         End If
     End Sub
     Private Sub DataGrid1_KeyUp(ByVal eventSender As Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles DataGrid1.KeyUp
@@ -1396,6 +1398,9 @@ Ok2:
         If eventArgs.KeyCode = System.Windows.Forms.Keys.F12 Then
 
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
 
         End If
     End Sub

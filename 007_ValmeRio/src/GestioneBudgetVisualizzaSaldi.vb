@@ -186,6 +186,9 @@ errore:
 
         If eventArgs.KeyCode = Keys.F12 Then
             DataGrid2.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid2.Rows
+                r.Height = 19
+            Next
         Else
 
         End If

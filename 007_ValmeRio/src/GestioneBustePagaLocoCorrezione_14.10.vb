@@ -361,9 +361,12 @@ Partial Friend Class GestioneBustePagaLocoCorrezione_14
         If DataGrid2 Is Nothing Then
             Exit Sub
         End If
-        ' F12 sets the template row height to 19. This only affects rows created after the change.
+        ' F12 sets the row height to 19 for the rows shown and for rows created after the change.
         If eventArgs.KeyCode = System.Windows.Forms.Keys.F12 Then
             DataGrid2.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid2.Rows
+                r.Height = 19
+            Next
         End If
     End Sub
     ''' <summary>

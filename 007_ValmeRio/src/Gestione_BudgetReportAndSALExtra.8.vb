@@ -86,6 +86,9 @@ Partial Friend Class Gestione_BudgetReportAndSALExtra
         If DataGrid1 Is Nothing Then Exit Sub
         If KeyCode = System.Windows.Forms.Keys.F12 Then
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
         Else
         End If
     End Sub
@@ -96,6 +99,9 @@ Partial Friend Class Gestione_BudgetReportAndSALExtra
         If DataGrid2 Is Nothing Then Exit Sub
         If KeyCode = System.Windows.Forms.Keys.F12 Then
             DataGrid2.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid2.Rows
+                r.Height = 19
+            Next
         Else
         End If
 

@@ -738,8 +738,7 @@ Friend Class Gestione_Budget_ImmobilizziPFin
     End Sub
 
     ''' <summary>
-    ''' F12 sets the height in RowTemplate, which applies only to rows created after this point,
-    ''' such as those from the next Ridimensiona.
+    ''' F12 puts the height of the rows shown, and of rows created later, back to 19.
     ''' </summary>
     Private Sub DataGrid2_KeyUp(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles DataGrid2.KeyUp
         On Error Resume Next
@@ -748,6 +747,9 @@ Friend Class Gestione_Budget_ImmobilizziPFin
 
         If eventArgs.KeyCode = System.Windows.Forms.Keys.F12 Then
             DataGrid2.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid2.Rows
+                r.Height = 19
+            Next
         End If
 
     End Sub

@@ -42,6 +42,9 @@ Friend Class Gestione_RiepilogoPrevisionale
             DataGridViewAutoFilterColumnHeaderCell.RemoveFilter(DataGrid2)
             ' Restores the row height set on load.
             DataGrid2.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid2.Rows
+                r.Height = 19
+            Next
         End If
 
     End Sub

@@ -111,9 +111,11 @@ L0: 			On Error Resume Next
 		Dim KeyCode As System.Windows.Forms.Keys = eventArgs.KeyCode
 
 		If KeyCode = System.Windows.Forms.Keys.F12 Then
-			' RowTemplate affects only rows created afterwards. Rows already in the grid keep
-			' their height.
+			' F12 puts the height of the rows shown, and of rows created later, back to 19.
 			DataGrid1.RowTemplate.Height = 19
+			For Each r As DataGridViewRow In DataGrid1.Rows
+				r.Height = 19
+			Next
 			Exit Sub
 		End If
 

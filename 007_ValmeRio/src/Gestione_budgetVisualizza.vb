@@ -270,6 +270,9 @@ L1:
         If DataGrid1 Is Nothing Then Exit Sub
         If eventArgs.KeyCode = Keys.F12 Then
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
         Else
 
         End If

@@ -213,10 +213,12 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
     Private Sub DataGrid1_KeyUp(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles DataGrid1.KeyUp
         On Error Resume Next
         If DataGrid1 Is Nothing = True Then Exit Sub
-        ' RowTemplate only shapes rows added afterwards; rows already in the grid keep their
-        ' height.
+        ' F12 puts the height of the rows shown, and of rows created later, back to 19.
         If eventArgs.KeyCode = System.Windows.Forms.Keys.F12 Then
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
         Else
         End If
     End Sub

@@ -250,8 +250,11 @@ l1:
         With DataGrid1
 
 			If eventArgs.KeyCode = Keys.F12 Then
-				' RowTemplate only affects rows created afterwards, not rows already shown.
+				' F12 puts the height of the rows shown, and of rows created later, back to 19.
 				DataGrid1.RowTemplate.Height = 19
+				For Each r As DataGridViewRow In DataGrid1.Rows
+					r.Height = 19
+				Next
 			End If
 
 

@@ -33,8 +33,11 @@ Partial Friend Class I_PD
         If RADataGrid1 Is Nothing Then Exit Sub
 
         If KeyCode = System.Windows.Forms.Keys.F12 Then
-            ' RowTemplate affects only rows created after this, not rows already shown.
+            ' F12 puts the height of the rows shown, and of rows created later, back to 19.
             RADataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In RADataGrid1.Rows
+                r.Height = 19
+            Next
         Else
 
         End If

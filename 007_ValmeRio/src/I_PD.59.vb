@@ -380,10 +380,12 @@ Partial Friend Class I_PD
 
         On Error Resume Next
         If BP24_DGBustaPaga Is Nothing Then Exit Sub
-        ' RowTemplate height applies only to rows created afterwards. Rows already shown keep
-        ' their height.
+        ' F12 puts the height of the rows shown, and of rows created later, back to 19.
         If KeyCode = 123 Then
             BP24_DGBustaPaga.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In BP24_DGBustaPaga.Rows
+                r.Height = 19
+            Next
             Exit Sub
         Else
 

@@ -354,8 +354,11 @@ Partial Friend Class I_PD
         On Error Resume Next
         If DataGrid2 Is Nothing Then Exit Sub
         If eventArgs.KeyCode = System.Windows.Forms.Keys.F12 Then
-            ' F12 changes the template height only, so just rows created afterwards get height 19.
+            ' F12 puts the height of the rows shown, and of rows created later, back to 19.
             DataGrid2.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid2.Rows
+                r.Height = 19
+            Next
         Else
         End If
     End Sub

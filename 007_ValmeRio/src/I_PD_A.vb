@@ -477,9 +477,11 @@ Partial Friend Class I_PD
 		On Error Resume Next
 		If BPDataGrid1 Is Nothing Then Exit Sub
 		If eventArgs.KeyCode = System.Windows.Forms.Keys.F12 Then
-			' RowTemplate applies only to rows created afterwards, so rows already in the grid
-			' keep their height.
+			' F12 puts the height of the rows shown, and of rows created later, back to 19.
 			BPDataGrid1.RowTemplate.Height = 19
+			For Each r As DataGridViewRow In BPDataGrid1.Rows
+				r.Height = 19
+			Next
 			Exit Sub
 		End If
 	End Sub

@@ -465,8 +465,11 @@ Partial Friend Class I_partita_doppia_ConValuta
 
         If DataGrid2 Is Nothing Then Exit Sub
         If eventArgs.KeyCode = Keys.F12 Then
-            ' RowTemplate affects only rows added after this, not rows already shown.
+            ' F12 puts the height of the rows shown, and of rows created later, back to 19.
             DataGrid2.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid2.Rows
+                r.Height = 19
+            Next
 
 
         Else

@@ -1167,7 +1167,12 @@ esci:
         If DataGrid2 Is Nothing Then Exit Sub
 
         ' F12, key code 123, resets the row height to 19.
-        If eventArgs.KeyCode = 123 Then DataGrid2.RowTemplate.Height = 19
+        If eventArgs.KeyCode = 123 Then
+            DataGrid2.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid2.Rows
+                r.Height = 19
+            Next
+        End If
     End Sub
 
     ''' <summary>

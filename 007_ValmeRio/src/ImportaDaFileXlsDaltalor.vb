@@ -1695,9 +1695,12 @@ errore:
 
         On Error Resume Next
         If DataGrid2 Is Nothing Then Exit Sub
-        ' F12 changes the template height only; rows already shown keep their height.
+        ' F12 puts the height of the rows shown, and of rows created later, back to 19.
         If eventArgs.KeyCode = System.Windows.Forms.Keys.F12 Then
             DataGrid2.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid2.Rows
+                r.Height = 19
+            Next
             Exit Sub
         End If
 

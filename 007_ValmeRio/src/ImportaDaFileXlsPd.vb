@@ -1455,6 +1455,9 @@ Errore:
 		If eventArgs.KeyCode = Keys.F12 Then
 
 			DataGrid2.RowTemplate.Height = 19
+			For Each r As DataGridViewRow In DataGrid2.Rows
+				r.Height = 19
+			Next
 
 		End If
 

@@ -555,6 +555,9 @@ ehh:
         If KeyCode = Keys.F12 Then
 
             DataGrid2.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid2.Rows
+                r.Height = 19
+            Next
 
         Else
 

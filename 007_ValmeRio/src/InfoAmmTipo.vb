@@ -208,6 +208,9 @@ ErroreSalvataggio:
         If DataGrid1 Is Nothing Then Exit Sub
         If e.KeyCode = Keys.F12 Then
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
         Else
 
 

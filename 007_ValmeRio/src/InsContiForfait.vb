@@ -426,6 +426,9 @@ Friend Class InsContiForfait
 
         If KeyCode = System.Windows.Forms.Keys.F12 Then
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
         End If
 
     End Sub

@@ -30,6 +30,7 @@ Friend Class InsContiQuotaFissa
         EseguiSqlComm("delete from contiforfait where idautonumber=" & C_Riga & " and (quotaforfait=0 or quotaforfait is null)")
         EseguiSqlComm("update  contiforfait set quotafissa =0 where  idautonumber=" & C_Riga & " and (quotaforfait<>0)")
         Azzera()
+        Ridimensiona()
     End Sub
 
 
@@ -243,7 +244,8 @@ Friend Class InsContiQuotaFissa
         Exit Sub
 ' Resume Next carries on after the failing statement, so the grid refresh and the recordset close
 ' still run after the message.
-Errore: MsgBox(Err.Description)
+Errore: Errore = True
+        MsgBox(Err.Description)
         Resume Next
     End Sub
 
@@ -327,6 +329,9 @@ Errore: MsgBox(Err.Description)
             Case System.Windows.Forms.Keys.F12
                 ' F12 restores the row height set in Ridimensiona.
                 DataGrid1.RowTemplate.Height = 19
+                For Each r As DataGridViewRow In DataGrid1.Rows
+                    r.Height = 19
+                Next
             Case Else
         End Select
 

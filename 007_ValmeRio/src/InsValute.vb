@@ -651,6 +651,9 @@ L1:
         Select Case eventArgs.KeyCode
             Case Keys.F12
                 Me.DataGrid1.RowTemplate.Height = 19
+                For Each r As DataGridViewRow In Me.DataGrid1.Rows
+                    r.Height = 19
+                Next
             Case Else
         End Select
 
@@ -675,6 +678,9 @@ L1:
         Select Case eventArgs.KeyCode
             Case Keys.F12
                 Me.DataGrid2.RowTemplate.Height = 19
+                For Each r As DataGridViewRow In Me.DataGrid2.Rows
+                    r.Height = 19
+                Next
             Case Else
         End Select
 

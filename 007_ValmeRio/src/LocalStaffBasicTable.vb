@@ -472,6 +472,9 @@ ERR_ridi:
 		
 		If eventArgs.KeyCode = System.Windows.Forms.Keys.F12 Then
 			DataGrid1.RowTemplate.Height = 19
+			For Each r As DataGridViewRow In DataGrid1.Rows
+				r.Height = 19
+			Next
 		Else
 			
 		End If

@@ -236,9 +236,11 @@ Partial Friend Class M_ConciliaBadge
 		
 		Select Case eventArgs.KeyCode
 			Case System.Windows.Forms.Keys.F12
-				' F12 changes the height of the row template, which applies to rows added after
-				' this.
+				' F12 puts the height of the rows shown, and of rows created later, back to 19.
 				DataGrid1.RowTemplate.Height = 19
+				For Each r As DataGridViewRow In DataGrid1.Rows
+					r.Height = 19
+				Next
 		End Select
 	End Sub
 	Private Sub TraduciFormM_ConciliaBadge()

@@ -560,6 +560,9 @@ Partial Friend Class M_ConciliaBadgeCosti
 		' F12: altezza delle righe
 		If eventArgs.KeyCode = System.Windows.Forms.Keys.F12 Then
 			Me.DataGrid1.RowTemplate.Height = 19
+			For Each r As DataGridViewRow In Me.DataGrid1.Rows
+				r.Height = 19
+			Next
 
 		Else
 			' ***************************************************************************************

@@ -290,9 +290,11 @@ Partial Class M_ConciliaBadgeDebiti
         If DataGrid1 Is Nothing Then Exit Sub
 
         If eventArgs.KeyCode = Keys.F12 Then
-            ' RowTemplate affects only rows created afterwards, so existing rows keep their height
-            ' until the next reload.
+            ' F12 puts the height of the rows shown, and of rows created later, back to 19.
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
         End If
 
     End Sub

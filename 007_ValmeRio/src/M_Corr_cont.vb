@@ -467,9 +467,12 @@ FoutN_O:
         On Error Resume Next
         If DataGrid1 Is Nothing Then Exit Sub
 
-        ' F12 restores the row height. RowTemplate only applies to rows created after this.
+        ' F12 restores the row height, on the rows shown and on those created later.
         If eventArgs.KeyCode = Keys.F12 Then
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
         Else
         End If
     End Sub

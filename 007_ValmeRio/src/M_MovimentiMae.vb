@@ -989,6 +989,9 @@ Partial Friend Class M_MovimentiMae
 
         If eventArgs.KeyCode = Keys.F12 Then
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
         End If
 
     End Sub

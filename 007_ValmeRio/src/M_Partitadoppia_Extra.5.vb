@@ -183,9 +183,11 @@ Partial Friend Class M_Partitadoppia_Extra
 
 		Select Case eventArgs.KeyCode
 			Case System.Windows.Forms.Keys.F12
-				' RowTemplate applies to rows the grid creates after this point. Rows already
-				' shown keep their current height.
+				' F12 puts the height of the rows shown, and of rows created later, back to 19.
 				DataGrid1.RowTemplate.Height = 19
+				For Each r As DataGridViewRow In DataGrid1.Rows
+					r.Height = 19
+				Next
 
 		End Select
 	End Sub

@@ -262,9 +262,11 @@ Partial Friend Class M_Partitadoppia_Ripartisci
         On Error Resume Next
         If DataGrid1 Is Nothing = True Then Exit Sub
         If KeyCode = System.Windows.Forms.Keys.F12 Then
-            ' RowTemplate shapes only rows added afterwards; rows already in the grid keep their
-            ' height.
+            ' F12 puts the height of the rows shown, and of rows created later, back to 19.
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
         End If
 
     End Sub

@@ -92,9 +92,11 @@ Partial Friend Class M_Partitadoppia_RipartisciPatr
         If DataGrid1 Is Nothing Then Exit Sub
 
         If KeyCode = System.Windows.Forms.Keys.F12 Then
-            ' RowTemplate affects only rows created after this change. Existing rows keep their
-            ' height until the grid is reloaded.
+            ' F12 puts the height of the rows shown, and of rows created later, back to 19.
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
         End If
     End Sub
 
@@ -105,8 +107,11 @@ Partial Friend Class M_Partitadoppia_RipartisciPatr
         If DataGrid2 Is Nothing Then Exit Sub
 
         If KeyCode = System.Windows.Forms.Keys.F12 Then
-            ' This works like F12 on DataGrid1: only rows added later get height 19.
+            ' This works like F12 on DataGrid1: the rows shown, and rows added later, get height 19.
             DataGrid2.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid2.Rows
+                r.Height = 19
+            Next
         End If
     End Sub
     ''' <summary>

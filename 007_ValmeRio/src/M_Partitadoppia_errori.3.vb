@@ -373,9 +373,12 @@ Continua1:
         If DataGrid2 Is Nothing Then Exit Sub
         On Error Resume Next
 
-        ' 123 is Keys.F12. RowTemplate sets the height of rows the grid creates afterwards.
+        ' 123 is Keys.F12. It sets the height of the rows shown and of rows the grid creates later.
         If KeyCode = 123 Then
             DataGrid2.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid2.Rows
+                r.Height = 19
+            Next
             Exit Sub
         End If
 

@@ -259,9 +259,12 @@ Partial Friend Class M_Ripartisci
         Dim KeyCode As Short = eventArgs.KeyCode
         On Error Resume Next
         If DataGrid1 Is Nothing Then Exit Sub
-        ' RowTemplate only affects rows created afterwards. Rows already shown keep their height.
+        ' F12 puts the height of the rows shown, and of rows created later, back to 19.
         If KeyCode = System.Windows.Forms.Keys.F12 Then
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
         Else
         End If
     End Sub

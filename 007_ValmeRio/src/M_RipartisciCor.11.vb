@@ -231,9 +231,11 @@ Partial Friend Class M_RipartisciCor
             Exit Sub
         Else
             If eventArgs.KeyCode = Keys.F12 Then
-                ' RowTemplate affects only rows created afterwards, so existing rows keep their
-                ' height until the grid is reloaded.
+                ' F12 puts the height of the rows shown, and of rows created later, back to 19.
                 DataGrid1.RowTemplate.Height = 19
+                For Each r As DataGridViewRow In DataGrid1.Rows
+                    r.Height = 19
+                Next
             End If
         End If
     End Sub

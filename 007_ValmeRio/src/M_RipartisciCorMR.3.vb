@@ -237,9 +237,11 @@ Partial Friend Class M_RipartisciCorMR
 
 
         If eventArgs.KeyCode = Keys.F12 Then
-            ' The F12 height applies through the row template, so it affects rows created after
-            ' this.
+            ' The F12 height applies to the rows shown and to rows created after this.
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
         Else
         End If
     End Sub

@@ -196,10 +196,12 @@ Partial Friend Class MovimentiFiltri_Pd
 		If Keycode = System.Windows.Forms.Keys.C Then Exit Sub
 		
 		
-		' RowTemplate height applies to rows created afterwards, so existing rows change only
-		' after the grid is rebuilt.
+		' F12 puts the height of the rows shown, and of rows created later, back to 19.
 		If Keycode = System.Windows.Forms.Keys.F12 Then
 			DataGrid2.RowTemplate.Height = 19
+			For Each r As DataGridViewRow In DataGrid2.Rows
+				r.Height = 19
+			Next
 			Exit Sub
 		End If
 		

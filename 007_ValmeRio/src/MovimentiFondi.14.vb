@@ -16,6 +16,9 @@ Partial Friend Class MovimentiFondi
 		PosDgv1 = DataGridCBL.CurrentRow.Index
 		If KeyCode = Keys.F12 Then
 			DataGridCBL.RowTemplate.Height = 19
+			For Each r As DataGridViewRow In DataGridCBL.Rows
+				r.Height = 19
+			Next
 		Else
 			On Error Resume Next
 			' Se DataGrid non è istanziata, esci

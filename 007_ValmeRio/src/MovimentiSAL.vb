@@ -400,9 +400,11 @@ L0:
         PosDgv1 = DataGrid1.CurrentRow.Index
         If eventArgs.KeyCode = Keys.F12 Then
 
-            ' RowTemplate affects only rows created afterwards, so the new height shows after the
-            ' next refresh.
+            ' F12 puts the height of the rows shown, and of rows created later, back to 19.
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
 
         Else
 

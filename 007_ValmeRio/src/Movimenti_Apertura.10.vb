@@ -94,8 +94,11 @@ Partial Friend Class Movimenti_Apertura
         On Error Resume Next
         If DataGrid1 Is Nothing Then Exit Sub
         If eventArgs.KeyCode = Keys.F12 Then
-            ' RowTemplate only shapes rows created after this, not the rows already shown.
+            ' F12 puts the height of the rows shown, and of rows created later, back to 19.
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
         End If
 
     End Sub

@@ -187,6 +187,9 @@ Partial Friend Class Movimenti_OutOfRange
         If eventArgs.KeyCode = System.Windows.Forms.Keys.F12 Then
             DataGridViewAutoFilterColumnHeaderCell.RemoveFilter(DataGrid1)
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
             Exit Sub
         End If
         On Error GoTo 0

@@ -330,10 +330,13 @@ Errore:
         PosStart1 = DataGrid1.FirstDisplayedScrollingRowIndex
         PosDgv1 = DataGrid1.CurrentRow.Index
 
-        ' F12 only changes the row template height. It is checked before the Ctrl test so it works
-        ' without Ctrl.
+        ' F12 only puts the height of the rows shown, and of rows created later, back to 19. It is
+        ' checked before the Ctrl test so it works without Ctrl.
         If eventArgs.KeyCode = Keys.F12 Then
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
             Exit Sub
         End If
 

@@ -35,6 +35,9 @@ Partial Friend Class Movimenti_Ripartizione2
         PosDgv1 = DataGridContollo.CurrentRow.Index
         If eventArgs.KeyCode = Keys.F12 Then
             DataGridContollo.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGridContollo.Rows
+                r.Height = 19
+            Next
         ElseIf eventArgs.KeyCode = Keys.F3 Then
             MsgBox(S_Info_DblClick())
         End If

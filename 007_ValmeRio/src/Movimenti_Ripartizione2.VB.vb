@@ -38,10 +38,12 @@ Partial Friend Class Movimenti_Ripartizione2
         If DataGridRiassunto Is Nothing Then Exit Sub
         PosStart1Riassunto = DataGridRiassunto.FirstDisplayedScrollingRowIndex
         PosDgv1Riassunto = DataGridRiassunto.CurrentRow.Index
-        ' RowTemplate.Height only applies to rows created afterwards. Rows already in the grid
-        ' keep their height.
+        ' F12 puts the height of the rows shown, and of rows created later, back to 19.
         If eventArgs.KeyCode = Keys.F12 Then
             DataGridRiassunto.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGridRiassunto.Rows
+                r.Height = 19
+            Next
             Exit Sub
         End If
         If IsNt(eventArgs.KeyCode) Then Exit Sub
@@ -162,6 +164,9 @@ Partial Friend Class Movimenti_Ripartizione2
         PosDgv1Dett = DataGridDett.CurrentRow.Index
         If eventArgs.KeyCode = Keys.F12 Then
             DataGridDett.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGridDett.Rows
+                r.Height = 19
+            Next
             Exit Sub
         End If
         If IsNt(eventArgs.KeyCode) Then Exit Sub

@@ -1185,9 +1185,11 @@ Friend Class Movimenti_contiNr
         Dim KeyCode As System.Windows.Forms.Keys = eventArgs.KeyCode
         If (KeyCode = System.Windows.Forms.Keys.F12) Then
 
-            ' RowTemplate changes affect only rows created afterwards. Existing rows keep their
-            ' height until the next reload.
+            ' F12 puts the height of the rows shown, and of rows created later, back to 19.
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
         Else
         End If
 

@@ -32,6 +32,9 @@ Partial Friend Class Movimenti_contoImport
 
         If eventArgs.KeyCode = Keys.F12 Then
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
         Else
             If IsNt(eventArgs.KeyCode) Then Exit Sub
             On Error Resume Next

@@ -1185,6 +1185,9 @@ L0:
 
 		If eventArgs.KeyCode = Keys.F12 Then
 			DataGrid1.RowTemplate.Height = 19
+			For Each r As DataGridViewRow In DataGrid1.Rows
+				r.Height = 19
+			Next
 		End If
 
 		If IsNt(eventArgs.KeyCode) Then Exit Sub

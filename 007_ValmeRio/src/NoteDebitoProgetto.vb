@@ -793,9 +793,11 @@ Errore_Conversione:
 		PosDgv2 = DataGrid2.CurrentRow.Index
 
 		If eventArgs.KeyCode = Keys.F12 Then
-			' RowTemplate applies only to rows created afterwards, so the new height shows at the
-			' next reload.
+			' F12 puts the height of the rows shown, and of rows created later, back to 19.
 			DataGrid2.RowTemplate.Height = 19
+			For Each r As DataGridViewRow In DataGrid2.Rows
+				r.Height = 19
+			Next
 		Else
 
 			On Error Resume Next
@@ -1489,6 +1491,9 @@ EventExitSub:
 
 		If eventArgs.KeyCode = Keys.F12 Then
 			DataGrid1.RowTemplate.Height = 19
+			For Each r As DataGridViewRow In DataGrid1.Rows
+				r.Height = 19
+			Next
 		End If
 
 	End Sub

@@ -554,9 +554,12 @@ Friend Class NoteDebitoProgettoCorreggi
         End If
         PosStart2 = DataGrid2.FirstDisplayedScrollingRowIndex
         PosDgv2 = DataGrid2.CurrentRow.Index
-        ' F12 changes the row template, which affects only rows created afterwards.
+        ' F12 puts the height of the rows shown, and of rows created later, back to 19.
         If eventArgs.KeyCode = System.Windows.Forms.Keys.F12 Then
             DataGrid2.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid2.Rows
+                r.Height = 19
+            Next
             Exit Sub
         End If
 
@@ -1279,6 +1282,9 @@ Chiusura:
 
         If eventArgs.KeyCode = System.Windows.Forms.Keys.F12 Then
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
             Exit Sub
         End If
     End Sub

@@ -459,6 +459,9 @@ Errore:
         PosDgv2 = DataGrid1.CurrentRow.Index
         If eventArgs.KeyCode = Keys.F12 Then
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
         Else
             On Error Resume Next
             If IsNothing.IsNt(DataGrid1.Rows.Count) Then Exit Sub

@@ -230,6 +230,9 @@ Friend Class NoteDiDebitoModifica
 		If eventArgs.KeyCode = System.Windows.Forms.Keys.F12 Then
 			' F12 restores the row height of 19 that Ridimensiona sets.
 			DataGrid1.RowTemplate.Height = 19
+			For Each r As DataGridViewRow In DataGrid1.Rows
+				r.Height = 19
+			Next
 		Else
 		End If
 	End Sub

@@ -358,8 +358,11 @@ Command1_Click_Error:
 
         Select Case eventArgs.KeyCode
             Case System.Windows.Forms.Keys.F12
-                ' RowTemplate only affects rows added afterwards, not rows already shown.
+                ' F12 puts the height of the rows shown, and of rows created later, back to 19.
                 DataGrid1.RowTemplate.Height = 19
+                For Each r As DataGridViewRow In DataGrid1.Rows
+                    r.Height = 19
+                Next
             Case Else
 
         End Select

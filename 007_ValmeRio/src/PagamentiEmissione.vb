@@ -1057,9 +1057,11 @@ Friend Class PagamentiEmissione
 			Exit Sub
 		End If
 		If eventArgs.KeyCode = System.Windows.Forms.Keys.F12 Then
-			' RowTemplate affects only rows created afterwards, so the height applies from the
-			' next reload.
+			' F12 puts the height of the rows shown, and of rows created later, back to 19.
 			DataGrid1.RowTemplate.Height = 19
+			For Each r As DataGridViewRow In DataGrid1.Rows
+				r.Height = 19
+			Next
 		End If
 
 	End Sub
@@ -1072,6 +1074,9 @@ Friend Class PagamentiEmissione
 		End If
 		If eventArgs.KeyCode = System.Windows.Forms.Keys.F12 Then
 			DataGrid2.RowTemplate.Height = 19
+			For Each r As DataGridViewRow In DataGrid2.Rows
+				r.Height = 19
+			Next
 
 		End If
 	End Sub

@@ -825,6 +825,9 @@ ErrGestione:
 
         If e.KeyCode = Keys.F12 Then
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
         Else
             On Error Resume Next
             If e.KeyCode = Keys.Z Then

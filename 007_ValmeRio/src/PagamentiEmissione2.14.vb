@@ -348,6 +348,9 @@ Errore:
             DataGridViewAutoFilterColumnHeaderCell.RemoveFilter(DataGrid2)
 
             DataGrid2.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid2.Rows
+                r.Height = 19
+            Next
         Else
 
 

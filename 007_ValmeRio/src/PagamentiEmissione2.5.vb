@@ -203,11 +203,13 @@ Partial Friend Class PagamentiEmissione2
         Dim KeyCode As Short = eventArgs.KeyCode
         Dim Shift As Short = eventArgs.KeyData \ &H10000
 
-        ' Key code 123 is F12. It clears the column auto-filter and resets the row template height
-        ' to 19.
+        ' Key code 123 is F12. It clears the column auto-filter and puts the row height back to 19.
         If KeyCode = 123 Then
             DataGridViewAutoFilterColumnHeaderCell.RemoveFilter(DataGrid1)
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
             Exit Sub
         End If
         If IsNt(DataGrid1.Rows.Count) Then Exit Sub

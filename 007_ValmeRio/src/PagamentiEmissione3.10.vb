@@ -210,6 +210,9 @@ ERR_Gestione:
 
         If e.KeyCode = Keys.F12 Then
             DataGrid2.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid2.Rows
+                r.Height = 19
+            Next
         Else
             'Filtro banca
             On Error Resume Next

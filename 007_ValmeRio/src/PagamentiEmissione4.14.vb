@@ -191,6 +191,9 @@ errore:
         PosDgv2 = DataGrid2.CurrentRow.Index
         If e.KeyCode = Keys.F12 Then
             DataGrid2.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid2.Rows
+                r.Height = 19
+            Next
         Else
             On Error Resume Next
             If e.KeyCode = Keys.Z Then

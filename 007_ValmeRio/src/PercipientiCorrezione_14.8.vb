@@ -485,10 +485,12 @@ Partial Friend Class PercipientiCorrezione_14
 			Exit Sub
 		End If
 		
-		' F12 sets the template row height, which applies to rows created after this, not to rows
-		' already shown.
+		' F12 puts the height of the rows shown, and of rows created later, back to 19.
 		If eventArgs.KeyCode = Keys.F12 Then
 			DataGrid1.RowTemplate.Height = 19
+			For Each r As DataGridViewRow In DataGrid1.Rows
+				r.Height = 19
+			Next
 		Else
 
 		End If

@@ -238,6 +238,9 @@ Partial Friend Class ProgettiRendiconto
         If eventArgs.KeyCode = Keys.F12 Then
             ' F12 puts the row height back to the same 19 pixels set on reload.
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
         Else
         End If
     End Sub

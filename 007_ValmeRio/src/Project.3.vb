@@ -268,6 +268,9 @@ Partial Friend Class Project
 		' Key code 123 is F12.
 		If e.KeyCode = 123 Then
 			DataGrid1.RowTemplate.Height = 19
+			For Each r As DataGridViewRow In DataGrid1.Rows
+				r.Height = 19
+			Next
 		ElseIf e.KeyCode = Keys.D Then
 			N_riga = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("IdAutonumber").Value
 			sql = " DELETE from ProgettiSedi where "

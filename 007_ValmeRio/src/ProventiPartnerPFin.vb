@@ -1036,9 +1036,11 @@ L0:
         On Error Resume Next
         If DataGrid1 Is Nothing Then Exit Sub
         If eventArgs.KeyCode = Keys.F12 Then
-            ' The row template height applies only to rows created later, such as on the next
-            ' reload.
+            ' F12 puts the height of the rows shown, and of rows created later, back to 19.
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
         Else
 
         End If

@@ -221,6 +221,9 @@ ERR_Renamed:
         If DataGrid1 Is Nothing = True Then Exit Sub
         If eventArgs.KeyCode = System.Windows.Forms.Keys.F12 Then
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
         End If
     End Sub
     Private Sub TraduciFormRibaDistintaModifica()

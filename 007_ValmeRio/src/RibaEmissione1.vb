@@ -757,6 +757,9 @@ Friend Class RibaEmissione1
                 ' F12 clears all column filters.
                 DataGridViewAutoFilterColumnHeaderCell.RemoveFilter(DataGrid1)
                 DataGrid1.RowTemplate.Height = 19
+                For Each r As DataGridViewRow In DataGrid1.Rows
+                    r.Height = 19
+                Next
             Else
                 If IsNothing.IsNt(DataGrid1.Rows.Count) Then Exit Sub
                 On Error Resume Next

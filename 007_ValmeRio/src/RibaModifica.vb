@@ -264,8 +264,11 @@ Friend Class RibaModifica
         If DataGrid1 Is Nothing Then Exit Sub
         If e.KeyCode = Keys.F12 Then
 
-            ' RowTemplate applies only to rows created after this, such as on the next reload.
+            ' F12 puts the height of the rows shown, and of rows created later, back to 19.
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
         Else
 
         End If

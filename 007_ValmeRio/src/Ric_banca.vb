@@ -203,6 +203,9 @@ Friend Class Ric_banca
         If eventArgs.KeyCode = System.Windows.Forms.Keys.F12 Then
 
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
         ElseIf eventArgs.KeyCode = System.Windows.Forms.Keys.F18 Then
             On Error Resume Next
 

@@ -637,6 +637,9 @@ Partial Friend Class RipartizioneSpese
 
 		If eventArgs.KeyCode = System.Windows.Forms.Keys.F12 Then
 			DataGrid1.RowTemplate.Height = 19
+			For Each r As DataGridViewRow In DataGrid1.Rows
+				r.Height = 19
+			Next
 
 		Else
 

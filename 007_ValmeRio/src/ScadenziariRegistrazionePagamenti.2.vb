@@ -76,6 +76,9 @@ Partial Friend Class ScadenziariRegistrazionePagamenti
             DataGridViewAutoFilterColumnHeaderCell.RemoveFilter(DataGrid1)
             ' F12 removes every column filter and resets the row height to 19.
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
         Else
             If (eventArgs.Control And eventArgs.KeyCode = System.Windows.Forms.Keys.OemOpenBrackets) Or eventArgs.KeyCode = System.Windows.Forms.Keys.F3 Then
                 MsgBox(S_InfoCtrlZ_SelectAll() & vbCrLf & S_InfoCtrlX_UnSelectAll() & vbCrLf)

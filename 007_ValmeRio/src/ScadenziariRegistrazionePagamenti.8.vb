@@ -259,9 +259,11 @@ Partial Friend Class ScadenziariRegistrazionePagamenti
 
         If KeyCode = System.Windows.Forms.Keys.F12 Then
 
-            ' RowTemplate only shapes rows added after this point. Rows already shown keep their
-            ' height.
+            ' F12 puts the height of the rows shown, and of rows created later, back to 19.
             DataGrid2.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid2.Rows
+                r.Height = 19
+            Next
 
 
         Else

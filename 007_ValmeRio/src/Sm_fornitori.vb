@@ -162,6 +162,9 @@ Friend Class Sm_fornitori
         ' F12 sets the row template height back to 19.
         If eventArgs.KeyCode = Keys.F12 Then
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
         Else
         End If
     End Sub

@@ -216,6 +216,9 @@ Friend Class Sottosettori
         '=====Ridimensiona la riga secondo il comando ====
         If eventArgs.KeyCode = Keys.F12 Then
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
         Else
         End If
         '=====Ridimensiona la riga secondo il comando ====

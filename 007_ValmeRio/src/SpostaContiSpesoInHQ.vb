@@ -376,6 +376,9 @@ Friend Class SpostaContiSpesoInHQ
             Case Keys.F12
 
                 DataGrid2.RowTemplate.Height = 18
+                For Each r As DataGridViewRow In DataGrid2.Rows
+                    r.Height = 18
+                Next
             Case Else
 
 

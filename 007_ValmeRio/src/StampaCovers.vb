@@ -359,6 +359,9 @@ Errore_Command1:
         Else
             ' F12 resets row height to the 19 set after each load.
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
         End If
 
     End Sub

@@ -596,10 +596,12 @@ Partial Friend Class VisualizzaAcquisti
         If DataGrid1 Is Nothing Then Exit Sub
         Dim KeyCode As Short = eventArgs.KeyCode
 
-        ' F12 changes only the row template, so it affects rows created afterwards, not the rows
-        ' already shown.
+        ' F12 puts the height of the rows shown, and of rows created later, back to 19.
         If KeyCode = System.Windows.Forms.Keys.F12 Then
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
             Exit Sub
         End If
 

@@ -1048,8 +1048,11 @@ errtab:
         Dim KeyCode As Integer = eventArgs.KeyCode
 
         If KeyCode = Keys.F12 Then
-            ' Affects only rows created after this call, i.e. the next load.
+            ' Affects the rows shown and rows created after this call.
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
 
         Else
 

@@ -1442,9 +1442,12 @@ L0:
         On Error Resume Next
 
         If DataGrid1 Is Nothing Then Exit Sub
-        ' F12 sets the template height only, so rows already shown keep theirs.
+        ' F12 puts the height of the rows shown, and of rows created later, back to 19.
         If eventArgs.KeyCode = Keys.F12 Then
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
 
         End If
 

@@ -804,11 +804,13 @@ ConricaImpegniRic_Error:
         If DataGrid1 Is Nothing Then
             Exit Sub
         End If
-        ' RowTemplate.Height only affects rows created after this, so rows already shown keep
-        ' their height.
+        ' F12 puts the height of the rows shown, and of rows created later, back to 19.
         If eventArgs.KeyCode = System.Windows.Forms.Keys.F12 Then
 
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
         Else
 
         End If

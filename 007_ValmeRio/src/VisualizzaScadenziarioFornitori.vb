@@ -168,8 +168,11 @@ Friend Class VisualizzaScadenziarioFornitori
         Dim KeyCode As Short = eventArgs.KeyCode
         If KeyCode = System.Windows.Forms.Keys.F12 Then
 
-            ' RowTemplate height only affects rows created after this change.
+            ' F12 puts the height of the rows shown, and of rows created later, back to 19.
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
 
 
             Exit Sub

@@ -81,6 +81,9 @@ Friend Class FrmBloccaFatture
 		If eventArgs.KeyCode = Keys.F12 Then
 			DataGridViewAutoFilterColumnHeaderCell.RemoveFilter(DataGrid1)
 			DataGrid1.RowTemplate.Height = 19
+			For Each r As DataGridViewRow In DataGrid1.Rows
+				r.Height = 19
+			Next
 		End If
 
 		If eventArgs.KeyCode = Keys.Z Then

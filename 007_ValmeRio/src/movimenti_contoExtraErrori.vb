@@ -299,9 +299,12 @@ errori:
         PosStart1 = DataGrid1.FirstDisplayedScrollingRowIndex
         PosDgv1 = DataGrid1.CurrentRow.Index
         Dim KeyCode As Short = eventArgs.KeyCode
-        ' Key code 123 is F12. It only changes the template height used for rows created later.
+        ' Key code 123 is F12. It sets the rows shown, and rows created later, to height 19.
         If KeyCode = 123 Then
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
         Else
             If IsNt(KeyCode) Then Exit Sub
 
