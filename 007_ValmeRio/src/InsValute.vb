@@ -476,9 +476,11 @@ L2:
             TblOutput = "SELECT IdData From datereport WHERE (ID = " & rrcd2.Fields("idprogetto").Value & " )" & " AND (KindOfReport LIKE N'report') and " & " (IdData BETWEEN  CONVERT(DATETIME, '" & Year(rrcd2.Fields("DataInizio").Value) & "-" & Month(rrcd2.Fields("DataInizio").Value) & "-" & Day(rrcd2.Fields("DataInizio").Value) & "', 102) AND " & " CONVERT(DATETIME, '" & Year(rrcd2.Fields("DataFine").Value) & "-" & Month(rrcd2.Fields("DataFine").Value) & "-" & Day(rrcd2.Fields("DataFine").Value) & "', 102)  " & ")" & " order by iddata"
 
             rrcd0.Open(TblOutput, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
-            ' An empty report-date list ends the whole outer loop, so the remaining currency and
-            ' project rows are not processed.
-            If rrcd0.EOF Then Exit Do
+            ' An empty report-date list skips this currency and project row.
+            If rrcd0.EOF Then
+                rrcd0.Close()
+                GoTo L1
+            End If
             ' Periods are built from the project start up to each report date in turn. Example: a
             ' start of 1 Jan with report dates 31 Mar and 30 Jun gives 1 Jan to 31 Mar and 1 Apr
             ' to 30 Jun.
@@ -539,11 +541,13 @@ L2:
                             ' The report date is past the existing row, so the scan skips over
                             ' that row.
                             If DataCorrente > rrcd1.Fields("Fine").Value Then
-                                DataPrecedente = rrcd1.Fields("Fine").Value + 1
+                                DataPrecedente = DateSerial(Year(rrcd1.Fields("Fine").Value), Month(rrcd1.Fields("Fine").Value), Day(rrcd1.Fields("Fine").Value) + 1)
                             Else
                                 ' Otherwise the existing row is moved to start the day after the
                                 ' report date. A new row then covers DataPrecedente up to the
                                 ' report date.
+                                Dim TassoEsistente As Object = rrcd1.Fields("Tasso").Value
+                                Dim TassoCalcolatoEsistente As Object = rrcd1.Fields("TassoCalcolato").Value
                                 rrcd1.Fields("Inizio").Value = Date.FromOADate(DataCorrente.ToOADate() + 1)
 
                                 rrcd1.Update()
@@ -556,8 +560,8 @@ L2:
                                 End If
 
                                 rrcd1.Fields("idprogetto").Value = rrcd2.Fields("idprogetto").Value
-                                rrcd1.Fields("TassoCalcolato").Value = 0
-                                rrcd1.Fields("Tasso").Value = 1
+                                rrcd1.Fields("TassoCalcolato").Value = TassoCalcolatoEsistente
+                                rrcd1.Fields("Tasso").Value = TassoEsistente
                                 rrcd1.Fields("idsede").Value = Id_sede
                                 rrcd1.Fields("IdValuta").Value = rrcd2.Fields("id").Value
                                 DataPrecedente = DateSerial(Year(rrcd1.Fields("Fine").Value), Month(rrcd1.Fields("Fine").Value), Day(rrcd1.Fields("Fine").Value) + 1)
@@ -566,11 +570,11 @@ L2:
                         Else
                             DataInizioRecord = DateSerial(Year(rrcd1.Fields("Inizio").Value), Month(rrcd1.Fields("Inizio").Value), Day(rrcd1.Fields("Inizio").Value) - 1)
 
-                            ' The existing row starts later. If it starts the day after the report
-                            ' date, the scan jumps past its end. Otherwise the gap up to the day
+                            ' The existing row starts later. If it starts no later than the current
+                            ' start, the scan jumps past its end. Otherwise the gap up to the day
                             ' before it is filled with a new row.
                             Select Case DataInizioRecord
-                                Case DataCorrente
+                                Case Is < DataPrecedente
                                     DataPrecedente = DateSerial(Year(rrcd1.Fields("Fine").Value), Month(rrcd1.Fields("Fine").Value), Day(rrcd1.Fields("Fine").Value) + 1)
                                 Case Else
                                     rrcd1.AddNew()
