@@ -28,7 +28,7 @@ Module LeggiTabellaBustePaga
         FF_L66 = 0
 
         LeggiTabella.Open(sql, cn, adOpenKeyset, adLockPessimistic)
-        If LeggiTabella.EOF = False And IsNt(LeggiTabella.Fields("Idcontonpw").Value) = False Then
+        If LeggiTabella.EOF = False AndAlso IsNt(LeggiTabella.Fields("Idcontonpw").Value) = False Then
             FF_L66 = LeggiTabella.Fields("Idcontonpw").Value
         End If
         ' The recordset is closed only after the value has been copied into the return variable.
@@ -442,7 +442,7 @@ Module LeggiTabellaBustePaga
 
         leggiTabella.Open("select * from bustetabellacontiutili where id = 1", cn, adOpenKeyset, adLockPessimistic)
         ' The condition and the assignment share one line, so the 0 default survives any miss.
-        If leggiTabella.EOF = False And IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoDipendenti = leggiTabella.Fields("idconto").Value
+        If leggiTabella.EOF = False AndAlso IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoDipendenti = leggiTabella.Fields("idconto").Value
         leggiTabella.Close()
         leggiTabella = Nothing
     End Function
@@ -453,7 +453,7 @@ Module LeggiTabellaBustePaga
 
         ' Row 2.
         leggiTabella.Open("select * from bustetabellacontiutili where id = 2", cn, adOpenKeyset, adLockPessimistic)
-        If leggiTabella.EOF = False And IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoCoCoCo = leggiTabella.Fields("idconto").Value
+        If leggiTabella.EOF = False AndAlso IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoCoCoCo = leggiTabella.Fields("idconto").Value
         leggiTabella.Close()
         leggiTabella = Nothing
     End Function
@@ -464,7 +464,7 @@ Module LeggiTabellaBustePaga
 
         ' Row 3.
         leggiTabella.Open("select * from bustetabellacontiutili where id = 3", cn, adOpenKeyset, adLockPessimistic)
-        If leggiTabella.EOF = False And IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoInpsDebitoPersonale = leggiTabella.Fields("idconto").Value
+        If leggiTabella.EOF = False AndAlso IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoInpsDebitoPersonale = leggiTabella.Fields("idconto").Value
         leggiTabella.Close()
         leggiTabella = Nothing
     End Function
@@ -475,7 +475,7 @@ Module LeggiTabellaBustePaga
 
         ' Row 4.
         leggiTabella.Open("select * from bustetabellacontiutili where id = 4", cn, adOpenKeyset, adLockPessimistic)
-        If leggiTabella.EOF = False And IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoIrpefDebitoPersonale = leggiTabella.Fields("idconto").Value
+        If leggiTabella.EOF = False AndAlso IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoIrpefDebitoPersonale = leggiTabella.Fields("idconto").Value
         leggiTabella.Close()
         leggiTabella = Nothing
     End Function
@@ -486,7 +486,7 @@ Module LeggiTabellaBustePaga
 
         ' Row 5.
         leggiTabella.Open("select * from bustetabellacontiutili where id = 5", cn, adOpenKeyset, adLockPessimistic)
-        If leggiTabella.EOF = False And IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoInailDebitoPersonale = leggiTabella.Fields("idconto").Value
+        If leggiTabella.EOF = False AndAlso IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoInailDebitoPersonale = leggiTabella.Fields("idconto").Value
         leggiTabella.Close()
         leggiTabella = Nothing
     End Function
@@ -497,7 +497,7 @@ Module LeggiTabellaBustePaga
 
         ' Row 6.
         leggiTabella.Open("select * from bustetabellacontiutili where id = 6", cn, adOpenKeyset, adLockPessimistic)
-        If leggiTabella.EOF = False And IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoPagamentiModellounico = leggiTabella.Fields("idconto").Value
+        If leggiTabella.EOF = False AndAlso IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoPagamentiModellounico = leggiTabella.Fields("idconto").Value
         leggiTabella.Close()
         leggiTabella = Nothing
     End Function
@@ -508,7 +508,7 @@ Module LeggiTabellaBustePaga
 
         ' Row 7.
         leggiTabella.Open("select * from bustetabellacontiutili where id = 7", cn, adOpenKeyset, adLockPessimistic)
-        If leggiTabella.EOF = False And IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoInpsPersonaleEconomico = leggiTabella.Fields("idconto").Value
+        If leggiTabella.EOF = False AndAlso IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoInpsPersonaleEconomico = leggiTabella.Fields("idconto").Value
         leggiTabella.Close()
         leggiTabella = Nothing
     End Function
@@ -519,7 +519,7 @@ Module LeggiTabellaBustePaga
 
         ' Row 8.
         leggiTabella.Open("select * from bustetabellacontiutili where id = 8", cn, adOpenKeyset, adLockPessimistic)
-        If leggiTabella.EOF = False And IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoInailPersonaleEconomico = leggiTabella.Fields("idconto").Value
+        If leggiTabella.EOF = False AndAlso IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoInailPersonaleEconomico = leggiTabella.Fields("idconto").Value
         leggiTabella.Close()
         leggiTabella = Nothing
     End Function
@@ -530,7 +530,7 @@ Module LeggiTabellaBustePaga
 
         ' Row 9.
         leggiTabella.Open("select * from bustetabellacontiutili where id = 9", cn, adOpenKeyset, adLockPessimistic)
-        If leggiTabella.EOF = False And IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoDonazione = leggiTabella.Fields("idconto").Value
+        If leggiTabella.EOF = False AndAlso IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoDonazione = leggiTabella.Fields("idconto").Value
         leggiTabella.Close()
         leggiTabella = Nothing
     End Function
@@ -541,7 +541,7 @@ Module LeggiTabellaBustePaga
 
         ' Row 9, the same row F_ContoDonazione reads, so both return the same account.
         leggiTabella.Open("select * from bustetabellacontiutili where id = 9", cn, adOpenKeyset, adLockPessimistic)
-        If leggiTabella.EOF = False And IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoFdoGaranzia = leggiTabella.Fields("idconto").Value
+        If leggiTabella.EOF = False AndAlso IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoFdoGaranzia = leggiTabella.Fields("idconto").Value
         leggiTabella.Close()
         leggiTabella = Nothing
     End Function
@@ -553,7 +553,7 @@ Module LeggiTabellaBustePaga
         ' Row 10, municipal surcharge. FF_IrpefCom takes its account from the contact type
         ' instead.
         leggiTabella.Open("select * from bustetabellacontiutili where id = 10", cn, adOpenKeyset, adLockPessimistic)
-        If leggiTabella.EOF = False And IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoIrpefAddizionaleComunale = leggiTabella.Fields("idconto").Value
+        If leggiTabella.EOF = False AndAlso IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoIrpefAddizionaleComunale = leggiTabella.Fields("idconto").Value
         leggiTabella.Close()
         leggiTabella = Nothing
     End Function
@@ -564,7 +564,7 @@ Module LeggiTabellaBustePaga
 
         ' Row 11, regional surcharge. FF_IrpefReg takes its account from the contact type instead.
         leggiTabella.Open("select * from bustetabellacontiutili where id = 11", cn, adOpenKeyset, adLockPessimistic)
-        If leggiTabella.EOF = False And IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoIrpefAddizionaleRegionale = leggiTabella.Fields("idconto").Value
+        If leggiTabella.EOF = False AndAlso IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoIrpefAddizionaleRegionale = leggiTabella.Fields("idconto").Value
         leggiTabella.Close()
         leggiTabella = Nothing
     End Function
@@ -575,7 +575,7 @@ Module LeggiTabellaBustePaga
 
         ' Row 12.
         leggiTabella.Open("select * from bustetabellacontiutili where id = 12", cn, adOpenKeyset, adLockPessimistic)
-        If leggiTabella.EOF = False And IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoIrpefDebitoCoCoCo = leggiTabella.Fields("idconto").Value
+        If leggiTabella.EOF = False AndAlso IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoIrpefDebitoCoCoCo = leggiTabella.Fields("idconto").Value
         leggiTabella.Close()
         leggiTabella = Nothing
     End Function
@@ -586,7 +586,7 @@ Module LeggiTabellaBustePaga
 
         ' Row 13.
         leggiTabella.Open("select * from bustetabellacontiutili where id = 13", cn, adOpenKeyset, adLockPessimistic)
-        If leggiTabella.EOF = False And IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoInpsDebitoCoCoCo = leggiTabella.Fields("idconto").Value
+        If leggiTabella.EOF = False AndAlso IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoInpsDebitoCoCoCo = leggiTabella.Fields("idconto").Value
         leggiTabella.Close()
         leggiTabella = Nothing
     End Function
@@ -597,7 +597,7 @@ Module LeggiTabellaBustePaga
 
         ' Row 14.
         leggiTabella.Open("select * from bustetabellacontiutili where id = 14", cn, adOpenKeyset, adLockPessimistic)
-        If leggiTabella.EOF = False And IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoInailDebitoCoCoCo = leggiTabella.Fields("idconto").Value
+        If leggiTabella.EOF = False AndAlso IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoInailDebitoCoCoCo = leggiTabella.Fields("idconto").Value
         leggiTabella.Close()
         leggiTabella = Nothing
     End Function
@@ -608,7 +608,7 @@ Module LeggiTabellaBustePaga
 
         ' Row 15.
         leggiTabella.Open("select * from bustetabellacontiutili where id = 15", cn, adOpenKeyset, adLockPessimistic)
-        If leggiTabella.EOF = False And IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoIrpefDebitoApprendisti = leggiTabella.Fields("idconto").Value
+        If leggiTabella.EOF = False AndAlso IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoIrpefDebitoApprendisti = leggiTabella.Fields("idconto").Value
         leggiTabella.Close()
         leggiTabella = Nothing
     End Function
@@ -619,7 +619,7 @@ Module LeggiTabellaBustePaga
 
         ' Row 16.
         leggiTabella.Open("select * from bustetabellacontiutili where id = 16", cn, adOpenKeyset, adLockPessimistic)
-        If leggiTabella.EOF = False And IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoInpsEconomicoPERSONALEESPATRIATO = leggiTabella.Fields("idconto").Value
+        If leggiTabella.EOF = False AndAlso IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoInpsEconomicoPERSONALEESPATRIATO = leggiTabella.Fields("idconto").Value
         leggiTabella.Close()
         leggiTabella = Nothing
     End Function
@@ -630,7 +630,7 @@ Module LeggiTabellaBustePaga
 
         ' Row 17 of bustetabellacontiutili.
         leggiTabella.Open("select * from bustetabellacontiutili where id = 17", cn, adOpenKeyset, adLockPessimistic)
-        If leggiTabella.EOF = False And IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoInailEconomicoPERSONALEESPATRIATO = leggiTabella.Fields("idconto").Value
+        If leggiTabella.EOF = False AndAlso IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoInailEconomicoPERSONALEESPATRIATO = leggiTabella.Fields("idconto").Value
         leggiTabella.Close()
         leggiTabella = Nothing
     End Function
@@ -642,7 +642,7 @@ Module LeggiTabellaBustePaga
         ' This reads row 17 of tabellacontiutili, a different table from every other accessor
         ' here. Row ids in the two tables are independent.
         leggiTabella.Open("select * from tabellacontiutili where id = 17", cn, adOpenKeyset, adLockPessimistic)
-        If leggiTabella.EOF = False And IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoArrotondamento = leggiTabella.Fields("idconto").Value
+        If leggiTabella.EOF = False AndAlso IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoArrotondamento = leggiTabella.Fields("idconto").Value
         leggiTabella.Close()
         leggiTabella = Nothing
     End Function
@@ -653,7 +653,7 @@ Module LeggiTabellaBustePaga
 
         ' Row 18.
         leggiTabella.Open("select * from bustetabellacontiutili where id = 18", cn, adOpenKeyset, adLockPessimistic)
-        If leggiTabella.EOF = False And IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoOneriLocali = leggiTabella.Fields("idconto").Value
+        If leggiTabella.EOF = False AndAlso IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoOneriLocali = leggiTabella.Fields("idconto").Value
         leggiTabella.Close()
         leggiTabella = Nothing
     End Function
@@ -664,7 +664,7 @@ Module LeggiTabellaBustePaga
 
         ' Row 19.
         leggiTabella.Open("select * from bustetabellacontiutili where id = 19", cn, adOpenKeyset, adLockPessimistic)
-        If leggiTabella.EOF = False And IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoInpsDebitoPERSONALEESPATRIATO = leggiTabella.Fields("idconto").Value
+        If leggiTabella.EOF = False AndAlso IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoInpsDebitoPERSONALEESPATRIATO = leggiTabella.Fields("idconto").Value
         leggiTabella.Close()
         leggiTabella = Nothing
     End Function
@@ -675,7 +675,7 @@ Module LeggiTabellaBustePaga
 
         ' Row 20.
         leggiTabella.Open("select * from bustetabellacontiutili where id = 20", cn, adOpenKeyset, adLockPessimistic)
-        If leggiTabella.EOF = False And IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoIrpefDebitoPERSONALEESPATRIATO = leggiTabella.Fields("idconto").Value
+        If leggiTabella.EOF = False AndAlso IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoIrpefDebitoPERSONALEESPATRIATO = leggiTabella.Fields("idconto").Value
         leggiTabella.Close()
         leggiTabella = Nothing
     End Function
@@ -686,7 +686,7 @@ Module LeggiTabellaBustePaga
 
         ' Row 21.
         leggiTabella.Open("select * from bustetabellacontiutili where id = 21", cn, adOpenKeyset, adLockPessimistic)
-        If leggiTabella.EOF = False And IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoInailDebitoPERSONALEESPATRIATO = leggiTabella.Fields("idconto").Value
+        If leggiTabella.EOF = False AndAlso IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoInailDebitoPERSONALEESPATRIATO = leggiTabella.Fields("idconto").Value
         leggiTabella.Close()
         leggiTabella = Nothing
     End Function
@@ -697,7 +697,7 @@ Module LeggiTabellaBustePaga
 
         ' Row 22.
         leggiTabella.Open("select * from bustetabellacontiutili where id = 22", cn, adOpenKeyset, adLockPessimistic)
-        If leggiTabella.EOF = False And IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoInpsDebitoApprendisti = leggiTabella.Fields("idconto").Value
+        If leggiTabella.EOF = False AndAlso IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoInpsDebitoApprendisti = leggiTabella.Fields("idconto").Value
         leggiTabella.Close()
         leggiTabella = Nothing
     End Function
@@ -708,7 +708,7 @@ Module LeggiTabellaBustePaga
 
         ' Row 23.
         leggiTabella.Open("select * from bustetabellacontiutili where id = 23", cn, adOpenKeyset, adLockPessimistic)
-        If leggiTabella.EOF = False And IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoInailDebitoApprendisti = leggiTabella.Fields("idconto").Value
+        If leggiTabella.EOF = False AndAlso IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoInailDebitoApprendisti = leggiTabella.Fields("idconto").Value
         leggiTabella.Close()
         leggiTabella = Nothing
     End Function
@@ -719,7 +719,7 @@ Module LeggiTabellaBustePaga
 
         ' Row 24.
         leggiTabella.Open("select * from bustetabellacontiutili where id = 24", cn, adOpenKeyset, adLockPessimistic)
-        If leggiTabella.EOF = False And IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoInpsApprendistiEconomico = leggiTabella.Fields("idconto").Value
+        If leggiTabella.EOF = False AndAlso IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoInpsApprendistiEconomico = leggiTabella.Fields("idconto").Value
         leggiTabella.Close()
         leggiTabella = Nothing
     End Function
@@ -730,7 +730,7 @@ Module LeggiTabellaBustePaga
 
         ' Row 25.
         leggiTabella.Open("select * from bustetabellacontiutili where id = 25", cn, adOpenKeyset, adLockPessimistic)
-        If leggiTabella.EOF = False And IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoInailApprendistiEconomico = leggiTabella.Fields("idconto").Value
+        If leggiTabella.EOF = False AndAlso IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoInailApprendistiEconomico = leggiTabella.Fields("idconto").Value
         leggiTabella.Close()
         leggiTabella = Nothing
     End Function
@@ -741,7 +741,7 @@ Module LeggiTabellaBustePaga
 
         ' Row 26.
         leggiTabella.Open("select * from bustetabellacontiutili where id = 26", cn, adOpenKeyset, adLockPessimistic)
-        If leggiTabella.EOF = False And IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoOperai = leggiTabella.Fields("idconto").Value
+        If leggiTabella.EOF = False AndAlso IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoOperai = leggiTabella.Fields("idconto").Value
         leggiTabella.Close()
         leggiTabella = Nothing
     End Function
@@ -752,7 +752,7 @@ Module LeggiTabellaBustePaga
 
         ' Row 27.
         leggiTabella.Open("select * from bustetabellacontiutili where id = 27", cn, adOpenKeyset, adLockPessimistic)
-        If leggiTabella.EOF = False And IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoInpsDebitoOperai = leggiTabella.Fields("idconto").Value
+        If leggiTabella.EOF = False AndAlso IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoInpsDebitoOperai = leggiTabella.Fields("idconto").Value
         leggiTabella.Close()
         leggiTabella = Nothing
     End Function
@@ -763,7 +763,7 @@ Module LeggiTabellaBustePaga
 
         ' Row 28.
         leggiTabella.Open("select * from bustetabellacontiutili where id = 28", cn, adOpenKeyset, adLockPessimistic)
-        If leggiTabella.EOF = False And IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoIrpefDebitoOperai = leggiTabella.Fields("idconto").Value
+        If leggiTabella.EOF = False AndAlso IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoIrpefDebitoOperai = leggiTabella.Fields("idconto").Value
         leggiTabella.Close()
         leggiTabella = Nothing
     End Function
@@ -774,7 +774,7 @@ Module LeggiTabellaBustePaga
 
         ' Row 29.
         leggiTabella.Open("select * from bustetabellacontiutili where id = 29", cn, adOpenKeyset, adLockPessimistic)
-        If leggiTabella.EOF = False And IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoInailDebitoOperai = leggiTabella.Fields("idconto").Value
+        If leggiTabella.EOF = False AndAlso IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoInailDebitoOperai = leggiTabella.Fields("idconto").Value
         leggiTabella.Close()
         leggiTabella = Nothing
     End Function
@@ -785,7 +785,7 @@ Module LeggiTabellaBustePaga
 
         ' Row 30.
         leggiTabella.Open("select * from bustetabellacontiutili where id = 30", cn, adOpenKeyset, adLockPessimistic)
-        If leggiTabella.EOF = False And IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoInpsOperaiEconomico = leggiTabella.Fields("idconto").Value
+        If leggiTabella.EOF = False AndAlso IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoInpsOperaiEconomico = leggiTabella.Fields("idconto").Value
         leggiTabella.Close()
         leggiTabella = Nothing
     End Function
@@ -796,7 +796,7 @@ Module LeggiTabellaBustePaga
 
         ' Row 31.
         leggiTabella.Open("select * from bustetabellacontiutili where id = 31", cn, adOpenKeyset, adLockPessimistic)
-        If leggiTabella.EOF = False And IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoInailOperaiEconomico = leggiTabella.Fields("idconto").Value
+        If leggiTabella.EOF = False AndAlso IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoInailOperaiEconomico = leggiTabella.Fields("idconto").Value
         leggiTabella.Close()
         leggiTabella = Nothing
     End Function
@@ -807,7 +807,7 @@ Module LeggiTabellaBustePaga
 
         ' Row 32.
         leggiTabella.Open("select * from bustetabellacontiutili where id = 32", cn, adOpenKeyset, adLockPessimistic)
-        If leggiTabella.EOF = False And IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoInpsCoCoCo = leggiTabella.Fields("idconto").Value
+        If leggiTabella.EOF = False AndAlso IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoInpsCoCoCo = leggiTabella.Fields("idconto").Value
         leggiTabella.Close()
         leggiTabella = Nothing
     End Function
@@ -818,7 +818,7 @@ Module LeggiTabellaBustePaga
 
         ' Row 33, the last row with its own accessor.
         leggiTabella.Open("select * from bustetabellacontiutili where id = 33", cn, adOpenKeyset, adLockPessimistic)
-        If leggiTabella.EOF = False And IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoInailCoCoCo = leggiTabella.Fields("idconto").Value
+        If leggiTabella.EOF = False AndAlso IsNt(leggiTabella.Fields("idconto").Value) = False Then F_ContoInailCoCoCo = leggiTabella.Fields("idconto").Value
         leggiTabella.Close()
         leggiTabella = Nothing
     End Function
