@@ -190,6 +190,8 @@ L0:
 		Pagina = 0
 		TotaleAvere = 0
 		TotaleDare = 0
+		RiportoDare = 0
+		RiportoAvere = 0
 		Dim pass2 As Integer = 0
 		Dim PnEstratto0 As String = 0
 		Righe = 0
@@ -351,7 +353,7 @@ L0:
 
 
 		Dim Anno As Integer = Year(DataInizio1.Text)
-		pass2 = 0
+		If Check1.CheckState <> System.Windows.Forms.CheckState.Checked Then pass2 = 0
 		C_rig = 0
 		Do While rrcd5.EOF = False
 
@@ -369,8 +371,8 @@ L0:
 			C_rig += 1
 			If C_rig = 40 Then
 				Stampa_totali()
-				TotaleDare = 0
-				TotaleAvere = 0
+				RiportoDare = 0
+				RiportoAvere = 0
 			End If
 
 			rrcd5.Fields("Riga").Value = C_rig
