@@ -95,6 +95,13 @@ Friend Class LocalStaffBasicTable
 		End With
 		
 		rrcd1.Update()
+		If Err.Number <> 0 Then
+			MsgBox(Err.Description)
+			Errore = True
+			rrcd1.CancelUpdate()
+			Close_rrcd()
+			Exit Sub
+		End If
 		
 		Close_rrcd()
 		
@@ -198,8 +205,8 @@ Friend Class LocalStaffBasicTable
     End Sub
 	
 	''' <summary>
-	''' Runs on close. Exits early when IsNt(C_IdStato) holds; Azzera sets C_IdStato to 0 after each
-	''' save and delete.
+	''' Runs on close. Exits early when IsNt(C_IdStato) holds; Azzera restores C_IdStato to the current
+	''' state after each save and delete.
 	''' </summary>
 	Private Sub AggiornaRighe()
 		On Error Resume Next
@@ -275,14 +282,14 @@ Friend Class LocalStaffBasicTable
 		sql = sql & vbCrLf & "            , 7"
 
 		sql = sql & vbCrLf & " from  BustePagaLocoLocalCharges BLC"
-		' The NOT EXISTS check on IdTipoAnagrafica 7, IdConto and IdStato is what keeps repeated
+		' The NOT EXISTS check on IdTipoAnagrafica 7, IdContoA and IdStato is what keeps repeated
 		' closes from inserting the same pair twice.
-		sql = sql & vbCrLf & " WHERE NOT EXISTS (SELECT IdConto From BustePagaStd2024"
+		sql = sql & vbCrLf & " WHERE NOT EXISTS (SELECT IdContoA From BustePagaStd2024"
 		
 		sql = sql & vbCrLf & "                      WHERE IdTipoAnagrafica = 7"
-		sql = sql & vbCrLf & "                      AND IdConto = BLC.IdConto"
+		sql = sql & vbCrLf & "                      AND IdContoA = BLC.IdConto"
 		sql = sql & vbCrLf & "                      AND IdStato = BLC.IdStato)"
-		sql = sql & vbCrLf & " AND Not IdStato = " & C_IdStato
+		sql = sql & vbCrLf & " AND BLC.IdStato = " & C_IdStato
 		
 		sql = sql & vbCrLf & " order by IdStato"
 
@@ -413,9 +420,9 @@ ERR_ridi:
 	
 	Private Sub Azzera()
 		Descrizione.Text = ""
-		' Also clears C_IdStato, which Ridimensiona, ControllaRighe and AggiornaRighe filter on.
+		' Also restores C_IdStato to the current state, which Ridimensiona, ControllaRighe and AggiornaRighe filter on.
 		C_ContoCosto = 0
-		C_IdStato = 0
+		C_IdStato = F_StatoSede(F_sede)
 	End Sub
 	
 	Private Sub Visualizza()
