@@ -73,11 +73,11 @@ Public Class LocoExpSynchro
         ' From here on, failing statements are skipped and the steps after them still run.
         On Error Resume Next
 
-        sql = " UPDATE ContattiRaggruppa SET IdNuovo = (Select IdNuovo from ContattiRaggruppa V where IdCancella = ContattiRaggruppa.IdCancella)"
+        sql = " UPDATE ContattiRaggruppa SET IdNuovo = (Select V.IdNuovo from ContattiRaggruppa V where V.IdCancella = ContattiRaggruppa.IdNuovo)"
 
-        sql += vbCrLf & "where  EXISTS (Select IdNuovo from ContattiRaggruppa V where IdNuovo = ContattiRaggruppa.IdCancella) "
+        sql += vbCrLf & "where  EXISTS (Select V.IdNuovo from ContattiRaggruppa V where V.IdCancella = ContattiRaggruppa.IdNuovo) "
 
-        sql += vbCrLf & "AND NOT (Select IdNuovo from ContattiRaggruppa V where IdCancella = ContattiRaggruppa.IdCancella) IS NULL "
+        sql += vbCrLf & "AND NOT (Select V.IdNuovo from ContattiRaggruppa V where V.IdCancella = ContattiRaggruppa.IdNuovo) IS NULL "
 
         cn.Execute(sql)
 
