@@ -263,8 +263,6 @@ L0:
 
         Dim KeyAscii As Short = CShort(Asc(e.KeyChar))
         If KeyAscii = 13 Or KeyAscii = 9 Then
-
-        End If
         If IsNt(C_Conto) = True Then
             DCBItem.Focus()
         Else
@@ -280,6 +278,7 @@ L0:
             If IsNt(C_Conto) = False And IsNt(C_IdGruppo) = False Then
                 DescrMovimento.Focus()
             End If
+        End If
         End If
     End Sub
 
