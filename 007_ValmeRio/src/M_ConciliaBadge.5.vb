@@ -3,8 +3,8 @@ Partial Class M_ConciliaBadge
 
     ''' <summary>
     ''' Fills the detail controls from the grid row's transaction in the workstation's TempLgg
-    ''' table. Null fields leave the previous selection's values, except the account, which is
-    ''' cleared.
+    ''' table. Null fields leave the previous selection's values, except the account and the
+    ''' amount, which are cleared.
     ''' </summary>
     Private Sub Visualizza()
         Dim RS As New ADODB.Recordset
@@ -23,6 +23,7 @@ Partial Class M_ConciliaBadge
         If Not IsNt(RS("idconto").Value) Then C_Conto = RS("idconto").Value
 
         C_Valuta = 1001
+        Importo.Text = ""
         If C_Valuta = 1001 Then
             If IsNumeric(RS("eurodepositi").Value) Then Importo.Text = FormatNumber(RS("eurodepositi").Value, 2)
         Else
