@@ -146,20 +146,20 @@ stoAggiorna:
                     ' Signs are normalised so that no column stays negative. For example, a
                     ' prelievi of -50 with depositi 0 becomes depositi 50 and prelievi 0.
                     If rrcd4.Fields("europrelievi").Value < 0 Then
-                        rrcd4.Fields("eurodepositi").Value = rrcd4.Fields("europrelievi").Value * -1
+                        rrcd4.Fields("eurodepositi").Value = rrcd4.Fields("eurodepositi").Value - rrcd4.Fields("europrelievi").Value
                         rrcd4.Fields("europrelievi").Value = 0
                     End If
                     If rrcd4.Fields("eurodepositi").Value < 0 Then
-                        rrcd4.Fields("europrelievi").Value = rrcd4.Fields("eurodepositi").Value * -1
+                        rrcd4.Fields("europrelievi").Value = rrcd4.Fields("europrelievi").Value - rrcd4.Fields("eurodepositi").Value
                         rrcd4.Fields("eurodepositi").Value = 0
                     End If
 
                     If rrcd4.Fields("importoprelievi").Value < 0 Then
-                        rrcd4.Fields("importodepositi").Value = rrcd4.Fields("importoprelievi").Value * -1
+                        rrcd4.Fields("importodepositi").Value = rrcd4.Fields("importodepositi").Value - rrcd4.Fields("importoprelievi").Value
                         rrcd4.Fields("importoprelievi").Value = 0
                     End If
                     If rrcd4.Fields("importodepositi").Value < 0 Then
-                        rrcd4.Fields("importoprelievi").Value = rrcd4.Fields("importodepositi").Value * -1
+                        rrcd4.Fields("importoprelievi").Value = rrcd4.Fields("importoprelievi").Value - rrcd4.Fields("importodepositi").Value
                         rrcd4.Fields("importodepositi").Value = 0
                     End If
 
@@ -206,6 +206,7 @@ stoAggiorna:
 
                     rrcd4.Fields("DValuta").Value = rrcd4.Fields("importodepositi").Value * 0
                     rrcd4.Fields("AValuta").Value = rrcd4.Fields("importoprelievi").Value * 0
+                    On Error GoTo 0
 
                     ' ************ Fine Colonne Valuta *****************
                     rrcd4.Update()
@@ -231,20 +232,20 @@ stoAggiorna:
                     rrcd4.Fields("europrelievi").Value = rcd.Fields("eurodepositi").Value
 
                     If rrcd4.Fields("europrelievi").Value < 0 Then
-                        rrcd4.Fields("eurodepositi").Value = rrcd4.Fields("europrelievi").Value * -1
+                        rrcd4.Fields("eurodepositi").Value = rrcd4.Fields("eurodepositi").Value - rrcd4.Fields("europrelievi").Value
                         rrcd4.Fields("europrelievi").Value = 0
                     End If
                     If rrcd4.Fields("eurodepositi").Value < 0 Then
-                        rrcd4.Fields("europrelievi").Value = rrcd4.Fields("eurodepositi").Value * -1
+                        rrcd4.Fields("europrelievi").Value = rrcd4.Fields("europrelievi").Value - rrcd4.Fields("eurodepositi").Value
                         rrcd4.Fields("eurodepositi").Value = 0
                     End If
 
                     If rrcd4.Fields("importoprelievi").Value < 0 Then
-                        rrcd4.Fields("importodepositi").Value = rrcd4.Fields("importoprelievi").Value * -1
+                        rrcd4.Fields("importodepositi").Value = rrcd4.Fields("importodepositi").Value - rrcd4.Fields("importoprelievi").Value
                         rrcd4.Fields("importoprelievi").Value = 0
                     End If
                     If rrcd4.Fields("importodepositi").Value < 0 Then
-                        rrcd4.Fields("importoprelievi").Value = rrcd4.Fields("importodepositi").Value * -1
+                        rrcd4.Fields("importoprelievi").Value = rrcd4.Fields("importoprelievi").Value - rrcd4.Fields("importodepositi").Value
                         rrcd4.Fields("importodepositi").Value = 0
                     End If
 
@@ -285,6 +286,7 @@ stoAggiorna:
 
                     rrcd4.Fields("DValuta").Value = rrcd4.Fields("importodepositi").Value * 0
                     rrcd4.Fields("AValuta").Value = rrcd4.Fields("importoprelievi").Value * 0
+                    On Error GoTo 0
                     ' ************ Fine Colonne Valuta *****************
                     rrcd4.Update()
 
