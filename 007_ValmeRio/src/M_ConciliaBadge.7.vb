@@ -143,7 +143,14 @@ Partial Friend Class M_ConciliaBadge
                 rrcd4.Fields("DValuta").Value = rrcd4.Fields("importodepositi").Value * 0
                 rrcd4.Fields("AValuta").Value = rrcd4.Fields("importoprelievi").Value * 0
 
+                Err.Clear()
                 rrcd4.Update()
+                If Err.Number <> 0 Then
+                    MsgBox(Err.Description, MsgBoxStyle.Critical)
+                    rrcd4.CancelUpdate()
+                    .Close()
+                    GoTo Chiusura
+                End If
 
                 ' The second row copies the original amounts unswapped. It is normalised with the
                 ' same negative-to-opposite rule as the first.
@@ -215,7 +222,14 @@ Partial Friend Class M_ConciliaBadge
 
                 rrcd4.Fields("DValuta").Value = rrcd4.Fields("importodepositi").Value * 0
                 rrcd4.Fields("AValuta").Value = rrcd4.Fields("importoprelievi").Value * 0
+                Err.Clear()
                 rrcd4.Update()
+                If Err.Number <> 0 Then
+                    MsgBox(Err.Description, MsgBoxStyle.Critical)
+                    rrcd4.CancelUpdate()
+                    .Close()
+                    GoTo Chiusura
+                End If
 
 
                 .MoveNext()
