@@ -105,8 +105,8 @@ Partial Class M_ConciliaBadge
 
 
         rrcd4.Fields("QuotaDeduzione").Value = 0
-        ' From here to the end of the procedure any runtime error, including one from Update,
-        ' moves on to the next statement, so a failed row gives no error.
+        ' From here to the end of the procedure any runtime error moves on to the next statement,
+        ' except that each Update is checked and a failed row stops the procedure with its error.
         On Error Resume Next
         rrcd4.Fields("DValuta").Value = 0
         rrcd4.Fields("AValuta").Value = 0
@@ -123,7 +123,9 @@ Partial Class M_ConciliaBadge
         rrcd4.Fields("AValuta").Value = rrcd4.Fields("importoprelievi").Value * 0
 
 
+        Err.Clear()
         rrcd4.Update()
+        If Err.Number <> 0 Then GoTo ScritturaFallita
 
 
         rrcd4.AddNew()
@@ -217,7 +219,9 @@ Partial Class M_ConciliaBadge
         rrcd4.Fields("AValuta").Value = rrcd4.Fields("importoprelievi").Value * 0
 
 
+        Err.Clear()
         rrcd4.Update()
+        If Err.Number <> 0 Then GoTo ScritturaFallita
         rm = Nothing
 
 
@@ -320,7 +324,9 @@ TrovaSalto1:
         rrcd4.Fields("AValuta").Value = rrcd4.Fields("importoprelievi").Value * 0
 
 
+        Err.Clear()
         rrcd4.Update()
+        If Err.Number <> 0 Then GoTo ScritturaFallita
 
 
         rrcd4.AddNew()
@@ -412,7 +418,9 @@ TrovaSalto1:
         rrcd4.Fields("AValuta").Value = rrcd4.Fields("importoprelievi").Value * 0
 
 
+        Err.Clear()
         rrcd4.Update()
+        If Err.Number <> 0 Then GoTo ScritturaFallita
         rm = Nothing
 
 
@@ -423,6 +431,17 @@ LeggixErrore:
 
 
         Exit Sub
+
+
+ScritturaFallita:
+        Dim nErrore As Integer = Err.Number
+        Dim sFonte As String = Err.Source
+        Dim sDescrizione As String = Err.Description
+        rrcd4.CancelUpdate()
+        rrcd3.Close()
+        rrcd4.Close()
+        On Error GoTo 0
+        Err.Raise(nErrore, sFonte, sDescrizione)
 
 
 RigeneraTabellaPrimaNota:
