@@ -3,6 +3,9 @@ Imports ADODB
 Partial Friend Class M_ConciliaBadge
 	Inherits System.Windows.Forms.Form
 	
+	' Last amount proposed in Importo_Enter, so a later entry does not adjust it again.
+	Private ImportoProposto As String = ""
+	
 	
 	Private Sub Importo_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Importo.Enter
 		
@@ -24,7 +27,10 @@ Partial Friend Class M_ConciliaBadge
 			' example, with Importo 100, Dare 80 and TotaleOriginale 50 it becomes 100 - (80 - 50)
 			' = 70.00. The "+ 0" terms do not change the value, and CDbl raises an error if Dare
 			' or TotaleOriginale is not numeric.
-			Importo.Text = FormatNumber(CDbl(Me.Importo.Text) + 0 - (CDbl(Me.Dare.Text) + 0 - (CDbl(Me.TotaleOriginale.Text) + 0)), 2)
+			If Me.Importo.Text <> ImportoProposto Then
+				Importo.Text = FormatNumber(CDbl(Me.Importo.Text) + 0 - (CDbl(Me.Dare.Text) + 0 - (CDbl(Me.TotaleOriginale.Text) + 0)), 2)
+				ImportoProposto = Importo.Text
+			End If
 		End If
 		With Importo
 			' Selecting the whole text means the next keystroke replaces the proposed amount
@@ -60,6 +66,7 @@ Partial Friend Class M_ConciliaBadge
 				End If
 				' The balance is recalculated before the proportion is shown, then the fields are
 				' cleared for the next share.
+				ImportoProposto = ""
 				Calcola_balance()
 				VisualizzaProporzione()
 				
