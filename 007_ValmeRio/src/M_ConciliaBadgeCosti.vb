@@ -89,7 +89,7 @@ Partial Friend Class M_ConciliaBadgeCosti
 				sql = sql & vbCrLf & " and " & StringaData(CDate(M_ConciliaBadge.DataFine.Text))
 			End If
 
-			sql = sql & vbCrLf & " AND EXISTS"
+			sql = sql & vbCrLf & " AND (EXISTS"
 			sql = sql & vbCrLf & "   (SELECT     IDContatto"
 			sql = sql & vbCrLf & "       FROM          "
 			sql = sql & vbCrLf & "       partitadoppia AS PP"
@@ -97,7 +97,7 @@ Partial Friend Class M_ConciliaBadgeCosti
 			sql = sql & vbCrLf & "       AND (P.NumeroTransazione = NumeroTransazione) AND (P.IdSede = IdSede))"
 			' Quotes are doubled so the badge stays inside the SQL literal. LIKE still treats %
 			' and _ in it as wildcards.
-			sql = sql & vbCrLf & "       or      (p.badge like '" & Replace(P_Badge, "'", "''") & "' and p.idprogettorendiconto = 10000001) "
+			sql = sql & vbCrLf & "       or      (p.badge like '" & Replace(P_Badge, "'", "''") & "' and p.idprogettorendiconto = 10000001)) "
 			sql = sql & vbCrLf & " GROUP BY "
 			sql = sql & vbCrLf & " P.seleziona, "
 			sql = sql & vbCrLf & " conti.ContoReport, "
@@ -166,13 +166,13 @@ Partial Friend Class M_ConciliaBadgeCosti
 				sql = sql & vbCrLf & " and " & StringaData(CDate(M_ConciliaBadge.DataFine.Text))
 			End If
 
-			sql = sql & vbCrLf & " AND EXISTS"
+			sql = sql & vbCrLf & " AND (EXISTS"
 			sql = sql & vbCrLf & "   (SELECT     IDContatto"
 			sql = sql & vbCrLf & "       FROM          "
 			sql = sql & vbCrLf & "       partitadoppia AS PP"
 			sql = sql & vbCrLf & "       WHERE      (IDContatto = " & F_IdBadge(P_Badge) & " ) "
 			sql = sql & vbCrLf & "       AND (P.NumeroTransazione = NumeroTransazione) AND (P.IdSede = IdSede))"
-			sql = sql & vbCrLf & "       or      (p.badge like '" & Replace(P_Badge, "'", "''") & "' and p.idprogettorendiconto = 10000001) "
+			sql = sql & vbCrLf & "       or      (p.badge like '" & Replace(P_Badge, "'", "''") & "' and p.idprogettorendiconto = 10000001)) "
 			sql = sql & vbCrLf & " GROUP BY "
 			sql = sql & vbCrLf & " P.seleziona, "
 			sql = sql & vbCrLf & " conti.ContoReport, "
@@ -334,13 +334,13 @@ Partial Friend Class M_ConciliaBadgeCosti
 				sql = sql & vbCrLf & " and " & StringaData(CDate(M_ConciliaBadge.DataFine.Text))
 			End If
 
-			sql = sql & vbCrLf & " AND EXISTS"
+			sql = sql & vbCrLf & " AND (EXISTS"
 			sql = sql & vbCrLf & "   (SELECT     IDContatto"
 			sql = sql & vbCrLf & "       FROM          "
 			sql = sql & vbCrLf & "       partitadoppia AS PP"
 			sql = sql & vbCrLf & "       WHERE      (IDContatto = " & F_IdBadge(P_Badge) & " ) "
 			sql = sql & vbCrLf & "       AND (P.NumeroTransazione = NumeroTransazione) AND (P.IdSede = IdSede))"
-			sql = sql & vbCrLf & "       or      (p.badge like '" & Replace(P_Badge, "'", "''") & "' and p.idprogettorendiconto = 10000001) "
+			sql = sql & vbCrLf & "       or      (p.badge like '" & Replace(P_Badge, "'", "''") & "' and p.idprogettorendiconto = 10000001)) "
 			sql = sql & vbCrLf & " GROUP BY "
 			sql = sql & vbCrLf & " P.seleziona, "
 			sql = sql & vbCrLf & " conti.ContoReport, "
@@ -408,13 +408,13 @@ Partial Friend Class M_ConciliaBadgeCosti
 				sql = sql & vbCrLf & " and " & StringaData(CDate(M_ConciliaBadge.DataFine.Text))
 			End If
 
-			sql = sql & vbCrLf & " AND EXISTS"
+			sql = sql & vbCrLf & " AND (EXISTS"
 			sql = sql & vbCrLf & "   (SELECT     IDContatto"
 			sql = sql & vbCrLf & "       FROM          "
 			sql = sql & vbCrLf & "       partitadoppia AS PP"
 			sql = sql & vbCrLf & "       WHERE      (IDContatto = " & F_IdBadge(P_Badge) & " ) "
 			sql = sql & vbCrLf & "       AND (P.NumeroTransazione = NumeroTransazione) AND (P.IdSede = IdSede))"
-			sql = sql & vbCrLf & "       or      (p.badge like '" & Replace(P_Badge, "'", "''") & "' and p.idprogettorendiconto = 10000001) "
+			sql = sql & vbCrLf & "       or      (p.badge like '" & Replace(P_Badge, "'", "''") & "' and p.idprogettorendiconto = 10000001)) "
 			sql = sql & vbCrLf & " GROUP BY "
 			sql = sql & vbCrLf & " P.seleziona, "
 			sql = sql & vbCrLf & " conti.ContoReport, "
@@ -468,7 +468,7 @@ Partial Friend Class M_ConciliaBadgeCosti
 		On Error Resume Next
 		' A partial transaction is worked out only when the selection exceeds the amount on
 		' M_ConciliaBadge.
-		If TotaleStorno.Text > M_ConciliaBadge.Importo.Text Then
+		If CDbl(TotaleStorno.Text) > CDbl(M_ConciliaBadge.Importo.Text) Then
 			Totale = 0
 			' Diff is the remaining amount minus the selection: TotaleOriginale, less Importo when
 			' that is filled, less TotaleStorno. It is negative when the selection overshoots.
@@ -519,7 +519,7 @@ Partial Friend Class M_ConciliaBadgeCosti
 	''' <summary>
 	''' Only clicks on the Seleziona column act. The tick is written straight to partitadoppia and
 	''' the grid reloaded. In line mode the update targets the single posting by IDtransazione; in
-	''' grouped mode it targets the account, group, transaction and site.
+	''' grouped mode it targets the account, group and site, limited to the badge's postings in the period.
 	''' </summary>
 	Private Sub DataGrid1_CellMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles DataGrid1.CellMouseClick
 		On Error Resume Next
@@ -540,9 +540,25 @@ Partial Friend Class M_ConciliaBadgeCosti
 		Else
 			sql = sql & vbCrLf & " where IDconto=" & Me.DataGrid1.Rows(Me.DataGrid1.CurrentRow.Index).Cells("idconto").Value
 			sql = sql & vbCrLf & " and IDGruppo=" & Me.DataGrid1.Rows(Me.DataGrid1.CurrentRow.Index).Cells("IdGruppo").Value
-			sql = sql & vbCrLf & " and numerotransazione=" & Me.DataGrid1.Rows(Me.DataGrid1.CurrentRow.Index).Cells("numerotransazione").Value
 			sql = sql & vbCrLf & " and IDsede=" & Me.DataGrid1.Rows(Me.DataGrid1.CurrentRow.Index).Cells("idsede").Value
-
+			' Only the postings the grouped row sums: the badge's, of the period, as in Ridimensiona.
+			Dim cmdSpunta As New ADODB.Command
+			cmdSpunta.ActiveConnection = cn
+			sql = sql & vbCrLf & " and idprogettorendiconto = 10000001"
+			If Not IsNt(M_ConciliaBadge.DataInizio.Text) And Not IsNt(M_ConciliaBadge.DataFine.Text) Then
+				sql = sql & vbCrLf & " and datatransazione between ? and ?"
+				cmdSpunta.Parameters.Append(cmdSpunta.CreateParameter("inizio", ADODB.DataTypeEnum.adDBTimeStamp, ADODB.ParameterDirectionEnum.adParamInput, , CDate(M_ConciliaBadge.DataInizio.Text)))
+				cmdSpunta.Parameters.Append(cmdSpunta.CreateParameter("fine", ADODB.DataTypeEnum.adDBTimeStamp, ADODB.ParameterDirectionEnum.adParamInput, , CDate(M_ConciliaBadge.DataFine.Text)))
+			End If
+			sql = sql & vbCrLf & " and (exists (select IDContatto from partitadoppia as PP where PP.IDContatto = ?"
+			sql = sql & vbCrLf & " and PP.NumeroTransazione = partitadoppia.NumeroTransazione and PP.IdSede = partitadoppia.IdSede)"
+			sql = sql & vbCrLf & " or badge like ?)"
+			cmdSpunta.Parameters.Append(cmdSpunta.CreateParameter("idbadge", ADODB.DataTypeEnum.adDouble, ADODB.ParameterDirectionEnum.adParamInput, , F_IdBadge(P_Badge)))
+			cmdSpunta.Parameters.Append(cmdSpunta.CreateParameter("badge", ADODB.DataTypeEnum.adVarWChar, ADODB.ParameterDirectionEnum.adParamInput, 20, CStr(P_Badge)))
+			cmdSpunta.CommandText = sql
+			cmdSpunta.Execute()
+			Ridimensiona()
+			Exit Sub
 		End If
 		EseguiSqlComm(sql)
 		On Error Resume Next
