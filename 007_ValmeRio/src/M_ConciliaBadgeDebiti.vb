@@ -48,7 +48,7 @@ Partial Class M_ConciliaBadgeDebiti
 
     Private Sub Ridimensiona()
 
-        On Error Resume Next
+        On Error GoTo ErroreQuery
 
         sql = "SELECT      "
         ' The column order here fixes the indexes used for widths and hiding below, and the
@@ -167,6 +167,10 @@ Partial Class M_ConciliaBadgeDebiti
             DataGrid1.Rows(0).Selected = False
             DataGrid1.Rows(CInt(PosDgv1)).Selected = True
         End If
+        Exit Sub
+ErroreQuery:
+        StringaExportDataGrid1 = ""
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
     End Sub
 
     Private Sub Check1_Click()
@@ -177,7 +181,7 @@ Partial Class M_ConciliaBadgeDebiti
 
         On Error Resume Next
 
-        If IsNt(DataGrid1.Rows.Count) Then Exit Sub
+        If DataGrid1.Rows.Count = 0 OrElse DataGrid1.CurrentRow Is Nothing Then Exit Sub
 
         ' Positions are saved first so the reload can return to the same row.
         PosStart1 = DataGrid1.FirstDisplayedScrollingRowIndex
@@ -226,6 +230,7 @@ Partial Class M_ConciliaBadgeDebiti
         DataSede.Text = CaricaValore("elencosedi", "città", "idsede", C_SedeCompetenza)
 
         ' The cost sent is always the grid's current row, whichever project was picked.
+        If DataGrid1.CurrentRow Is Nothing Then Exit Sub
         M_ConciliaBadge.TotaleOriginale.Text = FormatNumber(DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("Costo").Value, 2)
 
         M_ConciliaBadgeCosti.Activate()
