@@ -35,7 +35,7 @@ Partial Friend Class Correzione_contabilità
         sql = sql & vbCrLf & "      FROM  PartitaDoppiaUsers"
         sql = sql & vbCrLf & "          where "
         sql = sql & vbCrLf & "          NumeroTransazione = E.NumeroTransazione "
-        sql = sql & vbCrLf & "          and IdSede = PartitaDoppiaUsers.idSede "
+        sql = sql & vbCrLf & "          and IdSede = E.IdSede "
         sql = sql & vbCrLf & "          and DataCorr = (SELECT    Max(DataCorr)"
         sql = sql & vbCrLf & "              FROM            PartitaDoppiaUsers PU"
         sql = sql & vbCrLf & "              where NumeroTransazione = PartitaDoppiaUsers.NumeroTransazione   "
@@ -235,7 +235,7 @@ Partial Friend Class Correzione_contabilità
             TblInput = TblInput & " tipoiva,"
             TblInput = TblInput & " seziva "
             TblInput = TblInput & " having (((IdSede) = " & C_Sede & ")"
-            TblInput = TblInput & " and  seziva is null or seziva = 0) "
+            TblInput = TblInput & " and  (seziva is null or seziva = 0)) "
             TblInput = TblInput & " ORDER BY NumeroTransazione, DataTransazione"
 
             Apri_Cs()
