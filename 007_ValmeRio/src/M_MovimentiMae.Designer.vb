@@ -956,6 +956,7 @@ Partial Class M_MovimentiMae
         Me.ClientSize = New System.Drawing.Size(933, 664)
         Me.Controls.Add(Me.Frame4)
         Me.Controls.Add(Me.Frame2)
+        Me.Controls.Add(Me.Frame3)
         Me.Controls.Add(Me.DataGrid1)
         Me.Controls.Add(Me.Label10)
         Me.Cursor = System.Windows.Forms.Cursors.Default
