@@ -243,7 +243,7 @@ Partial Friend Class M_MovimentiMae
 
         ' An empty report date is seeded from the transaction date.
         If Not IsNothing.IsNt(Data.Text) And IsNothing.IsNt(Data_report.Text) Then Data_report.Text = Data.Text
-        With Data
+        With Data_report
             .Select(0, Len(.Text))
         End With
     End Sub
@@ -633,11 +633,11 @@ Partial Friend Class M_MovimentiMae
         VariabiliComuni.Variabile_passaggio = C_Sede
 
 
+        Ridimensiona()
         Check1.CheckState = CheckState.Unchecked
         On Error Resume Next
         If Not IsNothing.IsNt(DataGrid1.Rows.Count) Then Check1.CheckState = CheckState.Checked
 
-        Ridimensiona()
         On Error Resume Next
         CaricaValoriControlli.CaricaCB(DataCombo2, "SELECT  IdContatto, NomeSocietà From contatti ORDER BY NomeSocietà", "nomesocietà", "idcontatto")
         On Error Resume Next
@@ -711,6 +711,7 @@ Partial Friend Class M_MovimentiMae
         ' saldoeuro 750,00.
         Totale_e = TotDareSiEuro - TotAvereSiEuro
         saldoeuro.Text = FormatNumber(Totale_e, 2)
+        rs.Close()
     End Sub
 
     ''' <summary>
@@ -862,9 +863,9 @@ Partial Friend Class M_MovimentiMae
         ' testo colonne ================================================================================
 
         DataGrid1.Columns(0).Visible = False
-        DataGrid1.Columns(1).HeaderText = "Conto"
+        DataGrid1.Columns(1).HeaderText = "Budget Item"
         DataGrid1.Columns(1).Width = 100
-        DataGrid1.Columns(2).HeaderText = "Budget Item"
+        DataGrid1.Columns(2).HeaderText = "Conto"
         DataGrid1.Columns(2).Width = 300
         DataGrid1.Columns(3).HeaderText = "Descrizione"
         DataGrid1.Columns(3).Width = 300
@@ -949,7 +950,7 @@ Partial Friend Class M_MovimentiMae
         End If
 
         If Not IsNothing.IsNt(rs.Fields("DataFattura").Value) Then DataFattura.Text = rs.Fields.Item("DataFattura").Value
-        If Not IsNothing.IsNt(rs.Fields.Item("NumeroFattura").Value) Then NumeroFattura.Text = rs.Fields.Item("NumeroFattura").Value
+        If Not IsNothing.IsNt(rs.Fields.Item("NumerofatturaAcquisto").Value) Then NumeroFattura.Text = rs.Fields.Item("NumerofatturaAcquisto").Value
 
         If IsNumeric(rs.Fields.Item("importodepositi").Value) Then Importodepositi.Text = FormatNumber(rs.Fields.Item("importodepositi").Value, 2)
         If IsNumeric(rs.Fields.Item("importoprelievi").Value) Then Importoprelievi.Text = FormatNumber(rs.Fields.Item("importoprelievi").Value, 2)
