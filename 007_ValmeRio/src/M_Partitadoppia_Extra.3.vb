@@ -118,7 +118,7 @@ Nonesistementytest_ext:
 		rrcd4.MoveFirst()
 		C_SedeCompetenza = rrcd4.Fields("idsedecompetenza").Value
 		C_SedeAmm = rrcd4.Fields("idsedeamm").Value
-		Check3.CheckState = rrcd4.Fields("definito").Value
+		Check3.CheckState = If(CBool(rrcd4.Fields("definito").Value), CheckState.Checked, CheckState.Unchecked)
 		C_Valuta = rrcd4.Fields("IdValuta").Value
 		Data.Text = rrcd4.Fields("dataTransazione").Value
 		Data_report.Text = rrcd4.Fields("DataReport").Value
@@ -160,7 +160,7 @@ Nonesistementy:
 			rrcd4.MoveFirst()
 			C_SedeCompetenza = rrcd4.Fields("idsedecompetenza").Value
 			C_SedeAmm = rrcd4.Fields("idsedeamm").Value
-			Check3.CheckState = rrcd4.Fields("definito").Value
+			Check3.CheckState = If(CBool(rrcd4.Fields("definito").Value), CheckState.Checked, CheckState.Unchecked)
 			C_Valuta = rrcd4.Fields("IdValuta").Value
 			Data.Text = rrcd4.Fields("dataTransazione").Value
 			Data_report.Text = rrcd4.Fields("DataReport").Value
@@ -215,6 +215,7 @@ Errore_Carica:
         somma_avere_euro = CDbl(Euroavere.Text) + 0
         Totale_e = (somma_dare_euro) - (somma_avere_euro)
         saldoeuro.Text = FormatNumber(Totale_e, 2)
+        rrcdtotali.Close()
 
 
     End Sub
