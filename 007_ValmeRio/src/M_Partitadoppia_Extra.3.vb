@@ -55,9 +55,10 @@ Moveztest_ext:
             rrcd4.Fields("idsedeamm").Value = C_SedeAmm
             rrcd4.Fields("idsedecompetenza").Value = C_SedeCompetenza
             rrcd4.Fields("idprogettorendiconto").Value = Id_Progetto
-            ' The rate starts at 1 and stays 1 when IsNt holds for the euro sum of the row.
+            ' The rate starts at 1 and stays 1 when IsNt holds for the euro sum or the foreign sum
+            ' of the row.
             rrcd4.Fields("TassoCambio").Value = 1
-            If IsNt(rrcd4.Fields("eurodepositi").Value + rrcd4.Fields("europrelievi").Value) Then
+            If IsNt(rrcd4.Fields("eurodepositi").Value + rrcd4.Fields("europrelievi").Value) Or IsNt(rrcd4.Fields("importodepositi").Value + rrcd4.Fields("importoprelievi").Value) Then
             Else
                 ' The rate is local amount over euro amount, rounded to 6 places: 1500 deposited
                 ' locally against 1000 euro gives 1.5.

@@ -160,9 +160,8 @@ Partial Friend Class M_Partitadoppia_Extra
             rrcd1.Fields("idprogettorendiconto").Value = C_ProgettoRendiconto
             rrcd1.Fields("idsede").Value = Sede_Passaggio
 
-            ' From here on, a field assignment that raises is skipped and the save carries on to
-            ' Update.
-            On Error Resume Next
+            ' From here on, a field assignment that raises stops the save and the error is shown.
+            On Error GoTo ErroreSalvataggio
             rrcd1.Fields("Spunta").Value = .Check1.CheckState
 
             If Not IsNt(DataFattura.Text) Then
@@ -222,6 +221,7 @@ Partial Friend Class M_Partitadoppia_Extra
             If F_UsaBadge(rrcd1.Fields("idconto").Value) = True And Not IsNt(N_Badge) Then
                 rrcd1.Fields("Badge").Value = N_Badge
             End If
+            On Error GoTo ErroreSalvataggio
 
             'inserisco il tasso di cambio
             rrcd1.Fields("TassoCambio").Value = 1
@@ -233,7 +233,7 @@ Partial Friend Class M_Partitadoppia_Extra
 
             ' The sum reads back the fields just assigned, so the rate uses the two-decimal
             ' rounded amounts.
-            If Not IsNt(rrcd1.Fields("eurodepositi").Value + rrcd1.Fields("europrelievi").Value) Then
+            If Not IsNt(rrcd1.Fields("eurodepositi").Value + rrcd1.Fields("europrelievi").Value) And Not IsNt(rrcd1.Fields("importodepositi").Value + rrcd1.Fields("importoprelievi").Value) Then
                 rrcd1.Fields("TassoCambio").Value = Math.Round((rrcd1.Fields("importodepositi").Value + rrcd1.Fields("importoprelievi").Value) / (rrcd1.Fields("eurodepositi").Value + rrcd1.Fields("europrelievi").Value), 6)
             End If
 
@@ -241,13 +241,21 @@ Partial Friend Class M_Partitadoppia_Extra
             rrcd1.Close()
 
 
-            Aggiorna()
             On Error Resume Next
+            Aggiorna()
 
             Ridimensiona()
             ' Clearing N_riga makes the next save append a new row instead of rewriting this one.
             N_riga = 0
         End With
+        Exit Sub
+ErroreSalvataggio:
+        MsgBox(Err.Description)
+        Errore = True
+        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
     End Sub
 
     Private Sub M_Partitadoppia_Extra_FormClosed(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
@@ -363,9 +371,9 @@ Partial Friend Class M_Partitadoppia_Extra
         ' every header, width and visibility set here.
         With Me.DataGrid1
             .Columns.Item(0).Visible = False
-            .Columns.Item(1).HeaderText = "Conto"
+            .Columns.Item(1).HeaderText = "Budget Item"
             .Columns.Item(1).Width = 100
-            .Columns.Item(2).HeaderText = "Budget Item"
+            .Columns.Item(2).HeaderText = "Conto"
             .Columns.Item(2).Width = 300
             .Columns.Item(3).HeaderText = "Descrizione"
             .Columns.Item(3).Width = 300
