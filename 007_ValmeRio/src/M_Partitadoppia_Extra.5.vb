@@ -148,6 +148,7 @@ Partial Friend Class M_Partitadoppia_Extra
 		End If
 
 		' This field is read without the null check used for the other ids.
+		C_progettorendiconto_old = 0
 		C_progettorendiconto_old = AppoggioRS.Fields("idprogettorendiconto").Value
 
 
