@@ -109,8 +109,8 @@ Partial Friend Class M_Partitadoppia_Ripartisci
 				rrcd4.Fields("idsedeamm").Value = rrcd0.Fields("idsedeamm").Value
 				rrcd4.Fields("idsedecompetenza").Value = rrcd0.Fields("idsedecompetenza").Value
 
-				' From here on errors skip the failing statement instead of jumping to ERRORI, so
-				' a failing DValuta, AValuta or Badge assignment does not stop the posting.
+				' Until the Update below, errors skip the failing statement instead of jumping to
+				' ERRORI, so a failing DValuta, AValuta or Badge assignment does not stop the posting.
 				On Error Resume Next
 
 				rrcd4.Fields("DValuta").Value = 0
@@ -126,6 +126,7 @@ Partial Friend Class M_Partitadoppia_Ripartisci
 				rrcd4.Fields("DValuta").Value = rrcd4.Fields("importodepositi").Value * 0
 				rrcd4.Fields("AValuta").Value = rrcd4.Fields("importoprelievi").Value * 0
 
+				On Error GoTo ERRORI
 				rrcd4.Update()
 
 				rrcd4.AddNew()
@@ -161,10 +162,10 @@ Partial Friend Class M_Partitadoppia_Ripartisci
 							rrcd4.Fields("importoprelievi").Value = 0
 
 							rrcd4.Fields("eurodepositi").Value = 0
-							rrcd4.Fields("europrelievi").Value = rrcd0.Fields("eurodepositi").Value
+							rrcd4.Fields("europrelievi").Value = queEuro
 						Else
 							rrcd4.Fields("importodepositi").Value = 0
-							rrcd4.Fields("importoprelievi").Value = rrcd0.Fields("eurodepositi").Value
+							rrcd4.Fields("importoprelievi").Value = queEuro
 							rrcd4.Fields("europrelievi").Value = F_CambioInforEuro((rrcd4.Fields("importoprelievi").Value), rrcd4.Fields("DataReport").Value, ValutaOrigine.Text)
 							rrcd4.Fields("eurodepositi").Value = F_CambioInforEuro((rrcd4.Fields("importodepositi").Value), rrcd4.Fields("DataReport").Value, ValutaOrigine.Text)
 						End If
@@ -231,6 +232,7 @@ Partial Friend Class M_Partitadoppia_Ripartisci
                 rrcd4.Fields("DValuta").Value = rrcd4.Fields("importodepositi").Value * 0
                 rrcd4.Fields("AValuta").Value = rrcd4.Fields("importoprelievi").Value * 0
 
+				On Error GoTo ERRORI
 				rrcd4.Update()
 			End If
 
@@ -296,10 +298,10 @@ Partial Friend Class M_Partitadoppia_Ripartisci
 USCITA:
 		Call Close_rrcd()
 		Exit Sub
-' Shows the error, then continues with the statement after the one that failed.
+' Shows the error, then leaves through USCITA.
 ERRORI:
-        MsgBox(Err.ToString)
-        Resume Next
+        MsgBox(Err.Number & " " & Err.Description)
+        Resume USCITA
 		Resume USCITA
 		Command1_Click(Command1, New System.EventArgs())
     End Sub
