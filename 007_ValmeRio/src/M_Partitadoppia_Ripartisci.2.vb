@@ -225,7 +225,7 @@ Partial Friend Class M_Partitadoppia_Ripartisci
                 If UsaSedeAmm() Then
                     ComboSedeAmm.Focus()
                 Else
-                    ComboSede.Focus()
+                    DcBItem.Focus()
                 End If
             End If
         End If
