@@ -452,6 +452,11 @@ Partial Friend Class M_ConciliaBadge
 		End If
 	End Sub
 	Private Sub DatareportOrigine_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DatareportOrigine.Enter
+		If Not IsDate(DataOrigine.Text) Then
+			MsgBox(S_WrongDate, MsgBoxStyle.Critical)
+			DataOrigine.Focus()
+			Exit Sub
+		End If
 		' An empty report origin date, or one equal to today, is replaced by the origin date. The
 		' origin date is checked against the origin project, not the current one.
 		If IsNt(DatareportOrigine.Text) OrElse CDate(DatareportOrigine.Text) = Today Then

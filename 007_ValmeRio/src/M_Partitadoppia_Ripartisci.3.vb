@@ -15,7 +15,10 @@ Partial Friend Class M_Partitadoppia_Ripartisci
         Dim N As Double
 
         Cursor = System.Windows.Forms.Cursors.AppStarting
-        If IsNt(Controlla_correzione_Buste.N_transizioneRipartita) Then Exit Sub
+        If IsNt(Controlla_correzione_Buste.N_transizioneRipartita) Then
+            Cursor = System.Windows.Forms.Cursors.Default
+            Exit Sub
+        End If
 
         On Error Resume Next
         Apri_SCTemp()
@@ -138,6 +141,7 @@ Partial Friend Class M_Partitadoppia_Ripartisci
             End While
             .Close()
         End With
+        rrcd1.Close()
 
         On Error Resume Next
         Cursor = System.Windows.Forms.Cursors.AppStarting
@@ -547,6 +551,12 @@ Partial Friend Class M_Partitadoppia_Ripartisci
     End Sub
 
     Private Sub DatareportOrigine_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DatareportOrigine.Enter
+        If Not IsDate(DataOrigine.Text) Then
+            MsgBox(S_WrongDate, MsgBoxStyle.Critical)
+            DataOrigine.Focus()
+            Exit Sub
+        End If
+
         ' An empty report date, or one equal to today, is replaced with the entry date.
         If IsNt(DatareportOrigine.Text) OrElse CDate(DatareportOrigine.Text) = Today Then
             DatareportOrigine.Text = DataOrigine.Text

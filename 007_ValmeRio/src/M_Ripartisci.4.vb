@@ -29,6 +29,11 @@ Partial Friend Class M_Ripartisci
     End Sub
 
 	Private Sub DatareportOrigine_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DatareportOrigine.Enter
+		If Not IsDate(DataOrigine.Text) Then
+			MsgBox(S_WrongDate, MsgBoxStyle.Critical)
+			DataOrigine.Focus()
+			Exit Sub
+		End If
 		' An empty report date, or one still equal to today, defaults to the origin date.
 		If IsNt(DatareportOrigine.text) OrElse CDate(DatareportOrigine.text) = Today Then
 			DatareportOrigine.text = DataOrigine.text

@@ -518,6 +518,11 @@ Partial Friend Class M_RipartisciCor
 	End Sub
 	
 	Private Sub DatareportOrigine_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DatareportOrigine.Enter
+		If Not IsDate(DataOrigine.Text) Then
+			MsgBox(S_WrongDate, MsgBoxStyle.Critical)
+			DataOrigine.Focus()
+			Exit Sub
+		End If
 		' The report date is prefilled from the origin date when it is empty or still equal to
 		' today.
 		If IsNothing.IsNt(DatareportOrigine.Text) OrElse CDate(DatareportOrigine.Text) = Today Then DatareportOrigine.Text = DataOrigine.Text

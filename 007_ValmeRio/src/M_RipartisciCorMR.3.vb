@@ -312,6 +312,11 @@ Partial Friend Class M_RipartisciCorMR
     End Sub
 
     Private Sub DatareportOrigine_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DatareportOrigine.Enter
+        If Not IsDate(DataOrigine.Text) Then
+            MsgBox(S_WrongDate, MsgBoxStyle.Critical)
+            DataOrigine.Focus()
+            Exit Sub
+        End If
         ' The original report date follows the original date when it is empty or still shows
         ' today.
         If IsNt(DatareportOrigine.Text) OrElse CDate(DatareportOrigine.Text) = Today Then
