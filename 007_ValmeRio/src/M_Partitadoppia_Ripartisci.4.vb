@@ -165,7 +165,7 @@ Partial Class M_Partitadoppia_Ripartisci
 		End If
 		
 		ComboSedeAmm.Text = CaricaValore("elencosedi", "città", "idsede", C_SedeAmm)
-		SedeCompetenzaOrigine.Text = CaricaValore("elencosedi", "città", "idsede", C_SedeC)
+		SedeCompetenzaOrigine.Text = CaricaValore("elencosedi", "città", "idsede", C_SedeCompetenzaOrigine)
 		
 		Variabile_passaggio = C_Sede
 		
@@ -281,8 +281,8 @@ Partial Class M_Partitadoppia_Ripartisci
 		Dare.Text = FormatNumber(0, 2)
 		SedeDare = CDec(DareOrigine.Text) + 0
 		SedeAvere = CDec(AvereOrigine.Text) + 0
-		' Stores the amount as positive from here on, so later calls compare the entered credit
-		' instead; an entered debit above it is reset to the full amount.
+		' Compares against the amount as positive and then restores its sign, so later calls check
+		' the debit again; an entered debit above it is reset to the full amount.
 		If ImportoDaRipartire < 0 Then
 			ImportoDaRipartire = ImportoDaRipartire * -1
 			If SedeDare > ImportoDaRipartire Then
@@ -291,7 +291,7 @@ Partial Class M_Partitadoppia_Ripartisci
 				DareOrigine.Enabled = True
 				DareOrigine.Focus()
 			End If
-			ImportoDaRipartire = ImportoDaRipartire
+			ImportoDaRipartire = ImportoDaRipartire * -1
 		Else
 			If SedeAvere > ImportoDaRipartire Then
 				MsgBox(S_WrongAmount)

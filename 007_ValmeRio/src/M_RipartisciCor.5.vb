@@ -244,7 +244,7 @@ Errore:
                 MsgBox(S_WrongAmount) 'Importo Errato
                 DareOrigine = FormatNumber(ImportoDaRipartire, 2)
             End If
-            ImportoDaRipartire = ImportoDaRipartire
+            ImportoDaRipartire = ImportoDaRipartire * -1
 
         Else
             'controlla che l'importo sedeDare o SEdeAvere siano minori dell'importo della transizione

@@ -225,7 +225,7 @@ Partial Friend Class M_RipartisciCorMR
                 DareOrigine = FormatNumber(ImportoDaRipartire, 2)
 
             End If
-            ImportoDaRipartire = ImportoDaRipartire
+            ImportoDaRipartire *= -1
         Else
 
             If CDbl(SedeAvere) > ImportoDaRipartire Then
