@@ -210,8 +210,8 @@ Partial Class M_Partitadoppia_Ripartisci
 			rrcd1.Fields("Description").Value = rrcd2.Fields("descrizione").Value
 			rrcd1.Fields("DataReport").Value = rrcd2.Fields("DataReport").Value
 			
-			' From here on errors are skipped silently for the remaining rows and for the closing
-			' steps, since the L0 handler is not restored.
+			' Errors in the remaining fields are skipped silently (TempLgg has no DValuta or
+			' AValuta column); the L0 handler is restored before the update.
 			On Error Resume Next
 			
 			
@@ -230,6 +230,7 @@ Partial Class M_Partitadoppia_Ripartisci
 			
 			rrcd1.Fields("DValuta").Value = rrcd1.Fields("importodepositi").Value * 0
 			rrcd1.Fields("AValuta").Value = rrcd1.Fields("importoprelievi").Value * 0
+			On Error GoTo L0
 			rrcd1.Update()
 			If P + PP < ProgressBar1.Maximum Then PP = PP + P
 			ProgressBar1.Value = PP
