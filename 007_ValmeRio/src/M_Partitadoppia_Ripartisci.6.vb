@@ -192,6 +192,7 @@ Errori_Import:
         If IsNt(C_descrizione) Then
             Errore = True
             Description.Focus()
+            Exit Sub
         End If
         If IsNt(C_IdGruppo) Then
             Errore = True
