@@ -167,8 +167,8 @@ Partial Friend Class M_Partitadoppia_Ripartisci
 
         rrcd4.Fields("idprogettorendiconto").Value = C_progettorendicontoOrigine
 
-        ' The badge is taken from the original transaction's row on the same account. C_Badge is
-        ' not cleared here, so when no row matches, the value from an earlier lookup is written.
+        ' The badge is taken from the original transaction's row on the same account. When no row
+        ' matches, no badge is written.
         If F_UsaBadge(C_contoTransitorio) Then
             sql = " Select * from  PartitaDoppia"
             sql = sql & vbNewLine & " where "
@@ -178,11 +178,11 @@ Partial Friend Class M_Partitadoppia_Ripartisci
             rrcd3.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
             If Not rrcd3.EOF Then
                 C_Badge = rrcd3.Fields("Badge").Value
+                If Not IsNt(C_Badge) Then
+                    rrcd4.Fields("Badge").Value = C_Badge
+                End If
             End If
             rrcd3.Close()
-            If Not IsNt(C_Badge) Then
-                rrcd4.Fields("Badge").Value = C_Badge
-            End If
         End If
 
         'CALCOLO VALUTA
@@ -295,11 +295,11 @@ Partial Friend Class M_Partitadoppia_Ripartisci
             rrcd3.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
             If Not rrcd3.EOF Then
                 C_Badge = rrcd3.Fields("Badge").Value
+                If Not IsNt(C_Badge) Then
+                    rrcd4.Fields("Badge").Value = C_Badge
+                End If
             End If
             rrcd3.Close()
-            If Not IsNt(C_Badge) Then
-                rrcd4.Fields("Badge").Value = C_Badge
-            End If
         End If
 
         'CALCOLO VALUTA
@@ -363,10 +363,10 @@ Partial Friend Class M_Partitadoppia_Ripartisci
         Call MemorizzaContabilità()
         ProgressBar1.Visible = False
         GoTo fine
-' The error is shown and execution continues with the statement after the one that failed.
+' The error is shown and execution continues at fine, so nothing further is written.
 ERRORI:
-        MsgBox(Err.ToString)
-        Resume Next
+        MsgBox(Err.Number & " " & Err.Description)
+        Resume fine
         Resume fine
 
         Command1_Click(Command1, New EventArgs())
