@@ -74,10 +74,10 @@ Partial Friend Class M_Partitadoppia_Ripartisci
         rrcd4("idprogettorendiconto").Value = rrcd0("idprogettorendiconto").Value
 
 
-        ' This error handler stays active for the rest of the routine, including both Update calls
-        ' and the whole second line. Any failing assignment after this point is skipped without
-        ' notice.
-        On Error Resume Next
+        ' The default error handling stays active for the rest of the routine, including both
+        ' Update calls and the whole second line. Any failing assignment after this point is
+        ' raised to the caller.
+        On Error GoTo 0
 
         rrcd4("DValuta").Value = 0
         rrcd4("AValuta").Value = 0
@@ -162,7 +162,7 @@ Partial Friend Class M_Partitadoppia_Ripartisci
         rrcd4("idprogettoadmin").Value = C_Donor
 
 
-        On Error Resume Next
+        On Error GoTo 0
 
         rrcd4("DValuta").Value = 0
         rrcd4("AValuta").Value = 0
