@@ -175,7 +175,7 @@ Partial Friend Class M_Partitadoppia_RipartisciPatr
                 If Funzioni.UsaSedeAmm = True Then
                     ComboSedeAmm.Focus()
                 Else
-                    ComboSede.Focus()
+                    Data.Focus()
                 End If
             End If
         End If
@@ -261,7 +261,7 @@ Partial Friend Class M_Partitadoppia_RipartisciPatr
         If Not IsNothing.IsNt(N_transizioneRipartita) Then
 
 
-            ' From here on, errors are skipped. A DROP of a table that does not exist, or a CREATE
+            ' Until the summary query, errors are skipped. A DROP of a table that does not exist, or a CREATE
             ' of one that still does, does not stop the summary.
             On Error Resume Next
             Apri_SCTemp()
@@ -293,6 +293,8 @@ Partial Friend Class M_Partitadoppia_RipartisciPatr
             sql = " alter TABLE RiepilogoRipartizioni"
             sql = sql & vbCrLf & " add Descrizione nvarchar(100) NULL"
             EseguiSqlCommTmp(sql)
+
+            On Error GoTo ErroreRiepilogo
 
             sql = "SELECT "
             sql = sql & vbCrLf & " partitadoppia.Description,"
@@ -397,6 +399,7 @@ Partial Friend Class M_Partitadoppia_RipartisciPatr
                 Loop
                 .Close()
             End With
+            rrcd1.Close()
 
 
             On Error Resume Next
@@ -408,9 +411,17 @@ Partial Friend Class M_Partitadoppia_RipartisciPatr
 
             Me.Cursor = Cursors.Default
         Else
+            Me.Cursor = Cursors.Default
             Exit Sub
 
         End If
+        Exit Sub
+ErroreRiepilogo:
+        If rrcd0.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd0.Close()
+        ' A failed Update leaves the new row pending, and Close refuses a recordset with a pending edit.
+        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd1.CancelUpdate() : rrcd1.Close()
+        Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
     End Sub
 
     Private Sub Command2_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command2.Click
