@@ -25,7 +25,7 @@ Partial Friend Class M_Partitadoppia_RipartisciPatr
     End Sub
 
     Private Sub DareOrigine_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DareOrigine.Leave
-        If Not IsNt(DareOrigine.Text) Then
+        If IsNumeric(DareOrigine.Text) AndAlso Not IsNt(DareOrigine.Text) Then
             ' Mirrors the source debit amount into Dare whenever the field is left, with two
             ' decimals.
             Dare.Text = FormatNumber(DareOrigine.Text, 2)
@@ -188,6 +188,7 @@ Partial Friend Class M_Partitadoppia_RipartisciPatr
                 End With
                 DataOrigine.Focus()
             Else
+                DataOrigine.Text = dataTesto
                 ' A report date equal to today is overwritten with the source date, the same as an
                 ' empty one.
                 If IsNt(DatareportOrigine.Text) OrElse CDate(DatareportOrigine.Text) = Today Then
@@ -209,9 +210,7 @@ Partial Friend Class M_Partitadoppia_RipartisciPatr
                 If DataValiditaProgetto(CDate(DatareportOrigine.Text), C_progettoOrigine) = False Then
                     MsgBox(S_NonElDate, MsgBoxStyle.Critical)
                 End If
-                ' The checks above parse the text as typed. The formatted date is written back
-                ' only when both controllaDate checks pass; a failed validity check only warns.
-                DataOrigine.Text = dataTesto
+                ' The checks above parse the formatted date; a failed validity check only warns.
                 DatareportOrigine.Focus()
             End If
         End If
