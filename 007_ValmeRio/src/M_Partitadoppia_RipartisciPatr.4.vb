@@ -185,8 +185,8 @@ L1:
         SedeDare = DareOrigine.Text + 0
         SedeAvere = AvereOrigine.Text + 0
 
-        ' The sign flip is stored back in ImportoDaRipartire, so from here on the amount is
-        ' positive.
+        ' Compares against the amount as positive and then restores its sign, so later calls check
+        ' the debit again; an entered debit above it is reset to the full amount.
         If ImportoDaRipartire < 0 Then
             ImportoDaRipartire *= -1
             If SedeDare > ImportoDaRipartire Then
@@ -196,13 +196,13 @@ L1:
                 DareOrigine.Enabled = True
                 DareOrigine.Focus()
             End If
-            ImportoDaRipartire = ImportoDaRipartire
+            ImportoDaRipartire = ImportoDaRipartire * -1
         Else
             If SedeAvere > ImportoDaRipartire Then
                 MsgBox(S_WrongAmount())
-                DareOrigine.Text = FormatNumber(ImportoDaRipartire, 2)
-                DareOrigine.Enabled = True
-                DareOrigine.Focus()
+                AvereOrigine.Text = FormatNumber(ImportoDaRipartire, 2)
+                AvereOrigine.Enabled = True
+                AvereOrigine.Focus()
             End If
         End If
 
