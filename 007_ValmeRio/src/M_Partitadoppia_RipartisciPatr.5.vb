@@ -32,6 +32,7 @@ Partial Friend Class M_Partitadoppia_RipartisciPatr
         If IsNt(C_descrizione) Then
             Errore = True
             Description.Focus()
+            Exit Sub
         End If
 
         If IsNt(C_IdGruppoOrigine) Then
@@ -168,7 +169,7 @@ Partial Friend Class M_Partitadoppia_RipartisciPatr
     ''' admin site, 4 balance, 5 and up hidden ids.
     ''' </summary>
     Private Sub Ridimensiona()
-        On Error Resume Next
+        On Error GoTo ErrorHandlerM
         If C_ValutaOrigine = 1001 Then
             Label21.Text = "Ripartizione importo ai progetti - Euro"
             Stringa_sql = "SELECT "
