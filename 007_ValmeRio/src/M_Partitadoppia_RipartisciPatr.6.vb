@@ -199,6 +199,12 @@ L0:
             If Not IsNt(Rs.Fields("IDprogettorendiconto").Value) Then
                 C_Progetto = Rs.Fields("IDprogettorendiconto").Value
                 C_ProgettoRendiconto = C_Progetto
+                DcProgetto.Text = CaricaValore("progetti", "titolobreve", "id", C_Progetto)
+            End If
+
+            If Not IsNt(Rs.Fields("idsedecompetenza").Value) Then
+                C_SedeC = Rs.Fields("idsedecompetenza").Value
+                ComboSede.Text = CaricaValore("elencosedi", "città", "idsede", C_SedeC)
             End If
 
             If Not IsNt(Rs.Fields("idsedeamm").Value) Then
