@@ -162,6 +162,8 @@ Partial Class M_Partitadoppia_RipartisciPatr
         rrcd4.Fields("DareRendiconto").Value = 0
         rrcd4.Fields("AvereRendiconto").Value = 0
 
+        ' Both rows and the link are written in one transaction, so a failed save leaves nothing.
+        cn.BeginTrans()
         ' From here to the end of the Sub, a runtime error moves on to the next statement instead
         ' of stopping.
         On Error Resume Next
@@ -176,7 +178,15 @@ Partial Class M_Partitadoppia_RipartisciPatr
         rrcd4.Fields("DValuta").Value = rrcd4.Fields("importodepositi").Value * 0
         rrcd4.Fields("AValuta").Value = rrcd4.Fields("importoprelievi").Value * 0
 
+        Err.Clear()
         rrcd4.Update()
+        If Err.Number <> 0 Then
+            Dim ErrMsg1 As String = Err.Description
+            rrcd4.CancelUpdate()
+            cn.RollbackTrans()
+            MsgBox(ErrMsg1, MsgBoxStyle.Critical)
+            GoTo 0
+        End If
 
         ' The second row carries the contact and donor of the origin, which the transit row sets
         ' to 0.
@@ -270,7 +280,15 @@ Partial Class M_Partitadoppia_RipartisciPatr
         rrcd4.Fields("DValuta").Value = rrcd4.Fields("importodepositi").Value * 0
         rrcd4.Fields("AValuta").Value = rrcd4.Fields("importoprelievi").Value * 0
 
+        Err.Clear()
         rrcd4.Update()
+        If Err.Number <> 0 Then
+            Dim ErrMsg2 As String = Err.Description
+            rrcd4.CancelUpdate()
+            cn.RollbackTrans()
+            MsgBox(ErrMsg2, MsgBoxStyle.Critical)
+            GoTo 0
+        End If
 
 
         ' The link is added only if not already present, so running again does not duplicate it.
@@ -295,6 +313,7 @@ Partial Class M_Partitadoppia_RipartisciPatr
             rrcd3.Update()
         End If
         rrcd3.Close()
+        cn.CommitTrans()
 
 
         ' Value must not exceed Maximum, or ProgressBar throws. The step is added only while it
