@@ -100,8 +100,8 @@ Partial Friend Class M_Partitadoppia_RipartisciPatr
         rrcd4!definito = 0
 
 
-        ' On Error Resume Next stays in force for the rest of the method, so failures in later
-        ' assignments, including those for the second record, are silently skipped.
+        ' On Error Resume Next stays in force for the assignments up to the save, so failures in
+        ' those assignments are silently skipped.
         On Error Resume Next
         rrcd4!DValuta = 0
         rrcd4!AValuta = 0
@@ -117,6 +117,7 @@ Partial Friend Class M_Partitadoppia_RipartisciPatr
         rrcd4!AValuta = rrcd4!importoprelievi * 0
 
 
+        On Error GoTo 0
         rrcd4.Update()
 
 
