@@ -161,11 +161,12 @@ Partial Friend Class M_Partitadoppia_errori
             ' Math.Round uses banker's rounding by default, so 0.125 becomes 0.12, not 0.13.
             ' TriState.False drops the leading zero, so 0.5 is shown with nothing before the
             ' separator.
-            Eurodepositi.Text = FormatNumber(System.Math.Round(CambioUIC((DCValute.Text), CDbl(Importodepositi.Text), DataFattura.Text), 2), 2, TriState.False, , )
+            Eurodepositi.Text = FormatNumber(System.Math.Round(CambioUIC((DCValute.Text), CDbl(Importodepositi.Text), Data.Text), 2), 2, TriState.False, , )
         End If
         If (e.KeyCode = System.Windows.Forms.Keys.F10 And CInt(e.Shift) = 0) Then
-            ' F10 converts with Cambio at the document date and checks none of the F9
-            ' preconditions.
+            ' F10 converts with Cambio at the document date and checks only that the foreign
+            ' amount is numeric.
+            If Not VB.IsNumeric(Importodepositi.Text) Then Exit Sub
             Eurodepositi.Text = FormatNumber(Cambio(DCValute.Text, CDbl(Importodepositi.Text), DataFattura.Text), 2, TriState.False, , )
         End If
     End Sub
@@ -175,11 +176,12 @@ Partial Friend Class M_Partitadoppia_errori
             If IsNt(C_Valuta) Then DCValute.Focus() : Exit Sub
             If IsNt(Importoprelievi.Text) Then Exit Sub
             If Not IsDate(Data.Text) Then Data.Focus() : Exit Sub
-            ' Unlike the deposit side, this converts at Data.Text and is not rounded first.
+            ' Like the deposit side, this converts at Data.Text, but it is not rounded first.
             ' FormatNumber alone cuts it to two decimals.
             Europrelievi.Text = FormatNumber(CambioUIC((DCValute.Text), CDbl(Importoprelievi.Text), Data.Text), 2, TriState.False, , )
         End If
         If (e.KeyCode = System.Windows.Forms.Keys.F10 And CInt(e.Shift) = 0) Then
+            If Not VB.IsNumeric(Importoprelievi.Text) Then Exit Sub
             Europrelievi.Text = FormatNumber(Cambio(DCValute.Text, CDbl(Importoprelievi.Text), DataFattura.Text), 2, TriState.False, , )
         End If
     End Sub
