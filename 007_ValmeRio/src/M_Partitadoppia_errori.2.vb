@@ -205,17 +205,19 @@ errore:
                 DataGrid2.BeginEdit(True)
             Case "NrRes ", "NrPr", "Quantita"
                 DataGrid2.BeginEdit(True)
-            ' A tick is written to the database at once, with no separate save. The row is taken
-            ' from PosDgv1, which is the row recorded when editing last began.
+            ' A tick is written to the database at once, with no separate save. The row is the
+            ' one that was clicked.
             Case "Spunta"
                 Dim kz As Integer
                 kz = ControllaCheckCell(DataGrid2, e.ColumnIndex)
-                Check1.CheckState = System.Windows.Forms.CheckState.Unchecked
-                If kz Then Check1.CheckState = System.Windows.Forms.CheckState.Checked
                 ' kz is written as an integer flag. The same value also drives Check1.
                 sql = "update PartitaDoppia set Spunta= " & kz
-                sql = sql & vbCrLf & " where  idTransazione=" & DataGrid2.Rows(PosDgv1).Cells("idTransazione").Value
+                sql = sql & vbCrLf & " where  idTransazione=" & DataGrid2.Rows(e.RowIndex).Cells("idTransazione").Value
+                Err.Clear()
                 cn.Execute(sql)
+                If Err.Number <> 0 Then MsgBox(Err.Description) : Ridimensiona() : Exit Sub
+                Check1.CheckState = System.Windows.Forms.CheckState.Unchecked
+                If kz Then Check1.CheckState = System.Windows.Forms.CheckState.Checked
                 On Error Resume Next
                 Ridimensiona()
 
