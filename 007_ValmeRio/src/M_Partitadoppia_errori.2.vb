@@ -203,7 +203,7 @@ errore:
                 DataGrid2.BeginEdit(True)
             Case "datafattura"
                 DataGrid2.BeginEdit(True)
-            Case "NrRes ", "NrPr", "Quantita"
+            Case "NrRes", "NrPr", "Quantita"
                 DataGrid2.BeginEdit(True)
             ' A tick is written to the database at once, with no separate save. The row is the
             ' one that was clicked.

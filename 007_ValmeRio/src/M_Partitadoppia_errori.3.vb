@@ -106,7 +106,7 @@ Partial Friend Class M_Partitadoppia_errori
         If nome_colonna Like "DataFattura" Then
             GoTo Continua1
         End If
-        If nome_colonna Like "NrRes " Then
+        If nome_colonna Like "NrRes" Then
             GoTo Continua1
         End If
 
@@ -123,6 +123,7 @@ Partial Friend Class M_Partitadoppia_errori
 ' Only the columns that jumped here reach the save logic below.
 Continua1:
         Dim Campovariante As String
+        Dim ErroreQuantita As Exception = Nothing
 
         ' An empty quantity is stored as NULL and the handler ends there. Any other value is
         ' written through a keyset cursor with pessimistic locking, then the general path
@@ -141,11 +142,13 @@ Continua1:
             rrcd = rrcd1
             sql = "Select  " & nome_colonna & " from PartitaDoppia "
             sql = sql & vbCrLf & " where  idTransazione=" & DataGrid2.Rows(PosDgv1).Cells("idTransazione").Value
+            On Error GoTo Quantita_Errore
             rrcd.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
             rrcd.Fields(0).Value = DataGrid2.Rows(PosDgv1).Cells(nome_colonna).Value
             rrcd.Update()
             rrcd.Close()
+            On Error GoTo 0
             rrcd = Nothing
         End If
 
@@ -160,9 +163,9 @@ Continua1:
         Dim VEr_Stringa As String
         VEr_Stringa = ""
         VEr_Stringa = DataGrid2.Rows(PosDgv1).Cells(nome_colonna).Value
-        ' A numeric entry is normalised by converting it to Double and back under the current
-        ' culture. For example, "007" is saved as "7".
-        If IsNumeric(VEr_Stringa) Then
+        ' A numeric entry outside the text columns is normalised by converting it to Double and
+        ' back under the current culture. For example, "007" is saved as "7".
+        If IsNumeric(VEr_Stringa) And Not (nome_colonna Like "Description" Or nome_colonna Like "Ref_Nr" Or nome_colonna Like "NrPr" Or nome_colonna Like "NumeroFatturaAcquisto") Then
             Dim vv As Double = VEr_Stringa
             VEr_Stringa = vv
         End If
@@ -192,19 +195,6 @@ Continua1:
                 Exit Sub
             End If
 
-            ' This update matches on NumeroTransazione and idsede, not idTransazione, so it sets
-            ' the invoice date on every row of the transaction.
-            If nome_colonna Like "DataFattura" Then
-                DataFattura.Text = VEr_Stringa
-                sql = "Update PartitaDoppia Set "
-                sql = sql & vbCrLf & " DataFattura = " & StringaData(Val_Data)
-                sql = sql & vbCrLf & " where "
-                sql = sql & vbCrLf & " partitadoppia.NumeroTransazione=" & N_transizione
-                sql = sql & vbCrLf & " And "
-                sql = sql & vbCrLf & " partitadoppia.idsede=" & Sede_Passaggio
-
-                cn.Execute(sql)
-            End If
             ' Both date columns need dataReport, C_SedeCompetenza and C_ProgettoRendiconto to be
             ' filled before the report date is validated or saved.
             Dim DataReport_testo As String
@@ -239,6 +229,20 @@ Continua1:
                 Exit Sub
             End If
 
+
+            ' This update matches on NumeroTransazione and idsede, not idTransazione, so it sets
+            ' the invoice date on every row of the transaction.
+            If nome_colonna Like "DataFattura" Then
+                DataFattura.Text = VEr_Stringa
+                sql = "Update PartitaDoppia Set "
+                sql = sql & vbCrLf & " DataFattura = " & StringaData(Val_Data)
+                sql = sql & vbCrLf & " where "
+                sql = sql & vbCrLf & " partitadoppia.NumeroTransazione=" & N_transizione
+                sql = sql & vbCrLf & " And "
+                sql = sql & vbCrLf & " partitadoppia.idsede=" & Sede_Passaggio
+
+                cn.Execute(sql)
+            End If
 
             ' Like the invoice date, the report date is written to every row sharing
             ' NumeroTransazione and idsede.
@@ -350,6 +354,17 @@ Continua1:
         Ridimensiona()
         Calcola_balance()
         SalvaValore = ""
+        Exit Sub
+
+Quantita_Errore:
+        ErroreQuantita = Err.GetException()
+        Resume Quantita_Chiudi
+Quantita_Chiudi:
+        On Error Resume Next
+        rrcd1.CancelUpdate()
+        rrcd1.Close()
+        On Error GoTo 0
+        Throw ErroreQuantita
 
     End Sub
     ''' <summary>
