@@ -87,9 +87,9 @@ Partial Friend Class M_Partitadoppia_errori
         ' the DataSource assignment.
         FormattaDatagrid()
         DataGrid2.Columns(0).Visible = False
-        DataGrid2.Columns(1).HeaderText = "Conto"
+        DataGrid2.Columns(1).HeaderText = "Budget Item"
         DataGrid2.Columns(1).Width = 80
-        DataGrid2.Columns(2).HeaderText = "Budget Item"
+        DataGrid2.Columns(2).HeaderText = "Conto"
         DataGrid2.Columns(2).Width = 240
 
         DataGrid2.Columns(3).HeaderText = "Descrizione"
@@ -429,10 +429,15 @@ Partial Friend Class M_Partitadoppia_errori
 
 
         CaricaCB(DcBItem, sql, "Nomeconto", "idconto")
-        ' Reselects the stored account by its name-then-code text, and a failed lookup is skipped.
+        ' Reselects the stored account by its text in the same order as the listed items, and a
+        ' failed lookup is skipped.
         On Error Resume Next
         If IsNt(C_Conto) = False Then
-            DcBItem.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_Conto)
+            If Not Option12.Checked AndAlso Option10.Checked Then
+                DcBItem.Text = CaricaValore("conti", "contoreport + ' ' + nomeconto", "idconto", C_Conto)
+            Else
+                DcBItem.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_Conto)
+            End If
         End If
 
     End Sub
