@@ -105,8 +105,13 @@ Partial Friend Class M_Partitadoppia_errori
 			' confirmed and Aggiorna ran.
 			Chiudi = False
 			If MsgBox(S_Salvo, MsgBoxStyle.YesNo + MsgBoxStyle.Question) = MsgBoxResult.Yes Then
+				Err.Clear()
 				Aggiorna()
 				Me.Cursor = System.Windows.Forms.Cursors.Default 'Cursore
+				If Err.Number <> 0 Then
+					MsgBox(Err.Description, MsgBoxStyle.Critical)
+					Exit Sub
+				End If
 				Chiudi = True
 				Me.Close()
 			Else
@@ -151,8 +156,13 @@ Partial Friend Class M_Partitadoppia_errori
 				' Wait cursor while Aggiorna runs; it is restored before closing.
 				Me.Cursor = System.Windows.Forms.Cursors.AppStarting 'hour
 
+				Err.Clear()
 				Aggiorna()
 				Me.Cursor = System.Windows.Forms.Cursors.Default 'Cursore
+				If Err.Number <> 0 Then
+					MsgBox(Err.Description, MsgBoxStyle.Critical)
+					Exit Sub
+				End If
 				Me.Close()
 				Exit Sub
 			End If
@@ -206,8 +216,14 @@ Partial Friend Class M_Partitadoppia_errori
 			Loop 
 			Close_rrcd()
 			'cancella le righe corrispondenti alla transazione
+			Err.Clear()
 			sql = "delete from partitadoppia where " & "idtransazione=" & DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("idtransazione").Value
-			EseguiSqlComm(sql)
+			' Run here rather than through EseguiSqlComm, whose handler resumes and so clears Err.
+			cn.Execute(sql)
+			If Err.Number <> 0 Then
+				MsgBox(Err.Description, MsgBoxStyle.Critical)
+				Exit Sub
+			End If
 			sql = "update  fornitoripagamenti set importopagato = 0, idtransazione = 0, idsede = 0 "
 			sql = sql & vbCrLf & " where idtransazione=" & DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("idtransazione").Value
 			EseguiSqlComm(sql)
@@ -405,7 +421,7 @@ ControllaVar:
 		TestoBadge.Text = ""
 		' With a badge id set, the contact is preselected from it.
 		If Not IsNt(Id_Badge) Then
-			DataCombo2.Text = F_Badge(Id_Badge) & " " & CaricaValore("contatti", "nomesocietà", "idcontatto", Id_Badge)
+			DataCombo2.Text = CaricaValore("contatti", "nomesocietà", "idcontatto", Id_Badge) & " " & F_Badge(Id_Badge)
 			TestoBadge.Text = DataCombo2.Text
 		End If
 	End Sub
