@@ -154,8 +154,9 @@ EventExitSub:
 		sql = sql & vbCrLf & " and idsede = "
 		sql = sql & Sede_Passaggio
 		
-		On Error GoTo ERR1
+		On Error GoTo ERR0
 		Ado.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+		On Error GoTo ERR1
 		
 		Do While Ado.EOF = False
 			
@@ -215,9 +216,9 @@ EventExitSub:
 RES1: 
 			Ado.MoveNext()
 		Loop 
-		' From here on errors are ignored silently, including those from the Badge clear and the
+		' From here on errors are reported and skipped, including those from the Badge clear and the
 		' follow-up updates.
-		On Error Resume Next
+		On Error GoTo ERR1
 		Ado.Close()
 		sql = "update partitadoppia set Badge = NULL "
 		sql = sql & vbCrLf & "WHERE NumeroTransazione = " & N_transizione
@@ -238,6 +239,9 @@ RES1:
 ERR1: 
 		MsgBox(Err.Description)
 		Resume Next
+ERR0:
+		MsgBox(Err.Description)
+		Exit Sub
 	End Sub
 	Private Sub Calcola_balance()
 		
@@ -278,6 +282,7 @@ ERR1:
 		Totale_Euroaddebito = CDbl(Euroavere.Text) + 0
 		Totale_e = Totale_Euroaccredito - Totale_Euroaddebito
 		saldoeuro.Text = FormatNumber(Totale_e, 2)
+		AdoSaldo.Close()
 		
     End Sub
 End Class
