@@ -164,8 +164,8 @@ Partial Class M_Partitadoppia_errori
                 End If
                 rrcd1.Fields("Description").Value = C_descrizione
                 rrcd1.Fields("Ref_Nr").Value = Ref_Nr.Text
-                If Not IsDBNull(NrPr.Text) Then rrcd1.Fields("NrPr").Value = NrPr.Text
-                If Not IsDBNull(Quantita.Text) Then rrcd1.Fields("Quantita").Value = Quantita.Text
+                If Not IsNt(NrPr.Text) Then rrcd1.Fields("NrPr").Value = NrPr.Text
+                If Not IsNt(Quantita.Text) Then rrcd1.Fields("Quantita").Value = Quantita.Text
                 rrcd1.Fields("DataReport").Value = Data_report.Text
 
                 rrcd1.Fields("idprogetto").Value = Progetto_Collegato(rrcd1.Fields("idconto").Value)
@@ -190,8 +190,10 @@ Partial Class M_Partitadoppia_errori
                 rrcd1.Fields("dataFattura").Value = Data.Text
                 If Not IsNt(DataFattura.Text) Then rrcd1.Fields("DataFattura").Value = DataFattura.Text
                 If Not IsNt(NumeroFattura.Text) Then rrcd1.Fields("NumerofatturaAcquisto").Value = NumeroFattura.Text
+                If SalvataggioFallito() Then Exit Sub
                 On Error Resume Next
                 rrcd1.Update()
+                If SalvataggioFallito() Then Exit Sub
                 rrcd1.Close()
 
                 'Correzione Valuta
@@ -216,6 +218,20 @@ Partial Class M_Partitadoppia_errori
             End If
         End If
     End Sub
+
+    Private Function SalvataggioFallito() As Boolean
+        Dim nErr As Integer = Err.Number
+        Dim sErr As String = Err.Description
+        If nErr = 0 Then Return False
+        On Error Resume Next
+        If rrcd1.State <> ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        MsgBox(sErr)
+        Errore = True
+        Return True
+    End Function
 
     ''' <summary>
     ''' Loads the grid's current row into the form and sets N_riga, so the next save updates that
@@ -284,11 +300,14 @@ Partial Class M_Partitadoppia_errori
         C_descrizione = rrc.Fields("Description").Value
         Description.Text = rrc.Fields("Description").Value
         Ref_Nr.Text = rrc.Fields("Ref_Nr").Value
+        NrPr.Text = ""
+        Quantita.Text = ""
         If Not IsDBNull(rrc.Fields("NrPr").Value) Then NrPr.Text = rrc.Fields("NrPr").Value
         If Not IsDBNull(rrc.Fields("Quantita").Value) Then Quantita.Text = rrc.Fields("Quantita").Value
         C_Progetto = rrc.Fields("idprogetto").Value
         C_progettorendiconto_old = rrc.Fields("idprogettorendiconto").Value
 
+        NrRes.Text = ""
         If Not IsDBNull(rrc.Fields("NrRes").Value) Then NrRes.Text = rrc.Fields("nrRes").Value
 
         '----spunta-----
