@@ -13,8 +13,8 @@ Partial Friend Class M_Partitadoppia_errori
 		End If
 		Dim rrd As New ADODB.Recordset
 		' From here on, a failing line (for example a null column assigned to a Text property) is
-		' skipped and the next line runs. A field can therefore keep the value shown for the
-		' previous transaction.
+		' skipped and the next line runs. The row's own fields are cleared first; the fields Aggiorna
+		' writes to every row of the transaction (dates, administrative office) keep the value shown.
 		On Error Resume Next
 		N_riga = DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("idtransazione").Value
 		If IsNothing.IsNt(N_riga) = True Then
@@ -48,13 +48,20 @@ Partial Friend Class M_Partitadoppia_errori
 		DataFattura.Text = rrd.Fields("DataFattura").Value
 		Data_report.Text = rrd.Fields("Datareport").Value
 		NumeroFattura.Text = rrd.Fields("NumerofatturaAcquisto").Value
+		' Divert loads the row to post its reverse (N_riga is cleared below, so the save adds a new
+		' row): deposits go to the withdrawal fields and withdrawals to the deposit fields.
 		Importoprelievi.Text = FormatNumber(rrd.Fields("importodepositi").Value, 2)
 		Importodepositi.Text = FormatNumber(rrd.Fields("importoprelievi").Value, 2)
 		Europrelievi.Text = FormatNumber(rrd.Fields("eurodepositi").Value, 2)
 		Eurodepositi.Text = FormatNumber(rrd.Fields("europrelievi").Value, 2)
+		C_descrizione = ""
+		Description.Text = ""
+		Ref_Nr.Text = ""
 		C_descrizione = rrd.Fields("Description").Value
 		Description.Text = rrd.Fields("Description").Value
 		Ref_Nr.Text = rrd.Fields("Ref_Nr").Value
+		NrPr.Text = ""
+		Quantita.Text = ""
 		If IsDBNull(rrd.Fields("NrPr").Value) = False Then
 			NrPr.Text = rrd.Fields("NrPr").Value
 		End If
