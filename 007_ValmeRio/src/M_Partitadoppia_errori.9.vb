@@ -112,6 +112,8 @@ Err_DCBItem_SelectionChangeCommitted:
                 If IsNothing.IsNt(C_Conto) = False Then
                     DcBItem.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_Conto)
                 End If
+            Else
+                rrcd21.Close()
             End If
         Else
             If IsNothing.IsNt(C_Conto) Then
@@ -130,9 +132,12 @@ Err_DCBItem_SelectionChangeCommitted:
                     rrcd0.Open(TblInput, cn, 3, 3)
                     rrcd0.MoveFirst()
                     C_Progetto = rrcd0.Fields("idprogetto").Value
+                    rrcd0.Close()
                     If IsNothing.IsNt(C_Conto) = False Then
                         DcBItem.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_Conto)
                     End If
+                Else
+                    rrcd21.Close()
                 End If
             End If
         End If
