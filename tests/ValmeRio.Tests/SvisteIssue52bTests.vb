@@ -56,7 +56,7 @@ Public Class SvisteIssue52bTests
     <Fact>
     Public Sub IlDettaglioPercipienteGiaImportatoNonSiRaddoppia()
         Dim synchro = DbSynchro("PercipientiDettaglio")
-        Const Riga = "insert into [{0}].[dbo].[PercipientiDettaglio] (IdPercipienti, IdProgetto, IDConto, EuroPrelievi, ImportoPrelievi, Description, ComodoAutoNumberSede, idSedeLocale) values (40, 10000002, 100, 250, 250, @p0, 5002, 2)"
+        Const Riga = "insert into [{0}].[dbo].[PercipientiDettaglio] (IdPercipienti, IdProgetto, IDConto, EuroPrelievi, ImportoPrelievi, ImpIva, Description, ComodoAutoNumberSede, idSedeLocale) values (40, 10000002, 100, 250, 250, 0, @p0, 5002, 2)"
         Azienda.Sql(Ditta.Db, "delete from PercipientiDettaglio")
         Azienda.Sql(Ditta.Db, String.Format(Riga, Ditta.Db), "Consulenza")
         Azienda.Sql(Ditta.Db, String.Format(Riga, synchro), "Consulenza")
