@@ -1,0 +1,46 @@
+Imports System.Windows.Forms
+Imports Xunit
+
+''' <summary>
+''' A slip of issue 52 in 005's own copy of the import from an office (ImportaParziale).
+''' </summary>
+Public Class SvisteIssue52dTests
+    Implements IClassFixture(Of Azienda), IDisposable
+
+    Private ReadOnly Ditta As Azienda
+
+    Public Sub New(ditta As Azienda)
+        Me.Ditta = ditta
+        ditta.Apri()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Azienda.ChiudiForm()
+    End Sub
+
+    ''' <summary>Rates to euro's page (TabPage3): a project that takes its rates at the report date
+    ''' (UseDReport, not UseDDoc), whose only entry is reported before its first rate, is flagged
+    ''' on both sides (ErrField, ErrHq).</summary>
+    <Fact>
+    Public Sub UnProgettoADataReportSenzaCambioEMarcato()
+        Const Cambio = "insert into cambi (IdValuta, Inizio, Fine, Tasso, IdProgetto, IdSede) values (1002, @p0, @p1, 140, 10000002, 2)"
+        Azienda.Sql(Ditta.Db, "insert into valute (Id, Descrizione) values (1002, @p0)", "KES")
+        Azienda.Sql(Ditta.Db, "insert into progetti (ID, TitoloBreve, IdSede, IdWhat, UseDReport, UseDDoc) values (10000002, @p0, 2, 3, 1, 0)", "Pozzi Kenya")
+        Azienda.Sql(Ditta.Db, Cambio, New Date(2024, 4, 1), New Date(2024, 4, 30))
+        Azienda.Sql(Ditta.Db, "insert into partitadoppia (NumeroTransazione, DataTransazione, DataFattura, DataReport, IdConto, IdValuta, IdProgetto, idprogettorendiconto, IdSede, EuroDepositi, EuroPrelievi, ImportoDepositi, ImportoPrelievi) values (1, @p0, @p1, @p0, 100, 1002, 10000002, 10000002, 2, 10, 0, 1400, 0)", New Date(2024, 3, 15), New Date(2024, 4, 15))
+        Dim pc = CStr(Azienda.Campo("ApriDbSede", "NomePc"))
+        Dim sy = "CogeDatiSynchro" & pc
+        Azienda.Sql("master", "BACKUP DATABASE [" & Ditta.Db & "] TO DISK = N'C:\coge\Backup\" & Ditta.Db & ".bak'")
+        Azienda.Sql("master", "RESTORE DATABASE [" & sy & "] FROM DISK = N'C:\coge\Backup\" & Ditta.Db & ".bak' WITH REPLACE")
+        Azienda.Campo("Variabili", "StringaSynchro") = Azienda.Campo("ApriDbSede", "ConnServer") & "Database=" & sy & ";"
+        Azienda.Campo("VariabiliComuni", "Id_sede") = 2.0
+        Azienda.Campo("Funzioni_datadefinitiva", "Id_DataBilancio") = New Date(2023, 12, 31)
+        Dim f = Azienda.Maschera("ImportaParziale")
+        Azienda.ModaliChiuse(Sub() Azienda.Chiama("TreatForms", "LoadForm", "ImportaParziale", True))
+        Dim pagina = Azienda.Controllo(Of TabPage)(f, "TabPage3")
+        CType(pagina.Parent, TabControl).SelectedTab = pagina
+        Azienda.ModaliChiuse(Sub() Azienda.Evento(pagina, "OnEnter", EventArgs.Empty))
+        Dim r = Azienda.Sql(Ditta.Db, "select ErrField, ErrHq from [TempCambi" & pc & "] where IdProgetto = 10000002")
+        Assert.Equal({True, True}, r.Rows.Cast(Of DataRow).Single().ItemArray.Select(Function(v) CBool(v)))
+    End Sub
+End Class
