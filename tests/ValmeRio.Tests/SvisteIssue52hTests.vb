@@ -92,4 +92,50 @@ Public Class SvisteIssue52hTests
         Dim messaggi = Azienda.ModaliChiuse(Sub() Azienda.Evento(Controllo(f, "DatareportOrigine"), "OnEnter", EventArgs.Empty))
         Assert.Contains(CStr(Azienda.Chiama("ModuleTraduzioni", "S_WrongDate")), messaggi)
     End Sub
+
+    ''' <summary>Import from Excel (Command14) of two shares, the second without its date: the
+    ''' import tells of the second row's failure (from the first row on, errors were skipped
+    ''' silently).</summary>
+    <Fact>
+    Public Sub LImportDiUnaRigaSenzaDataAvverte()
+        Spesa(980, 300, 0)
+        Dim f = Ripartizione(980)
+        Dim file = IO.Path.Combine(IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), Ditta.Db & "r")).FullName, "Quote.xlsx")
+        Using libro As New ClosedXML.Excel.XLWorkbook()
+            Dim s = libro.AddWorksheet("Quote")
+            s.Cell(1, 1).Value = "Progetto"
+            For Each riga In {New Object() {2, New Date(2024, 5, 10), 200}, New Object() {3, Nothing, 100}}
+                Dim r = CInt(riga(0))
+                s.Cell(r, 1).Value = "ONG"
+                s.Cell(r, 2).Value = "Roma"
+                s.Cell(r, 4).Value = "B.7.1"
+                If riga(1) IsNot Nothing Then s.Cell(r, 6).Value = CDate(riga(1)) : s.Cell(r, 7).Value = CDate(riga(1))
+                s.Cell(r, 8).Value = "Quota " & r
+                s.Cell(r, 13).Value = CInt(riga(2))
+            Next
+            libro.SaveAs(file)
+        End Using
+        CType(f.GetType().GetProperty("OpenFileDialog1", Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), FileDialog).FileName = file
+        ' Yes to "'Quote' is the sheet you are looking for?", as to each box, whose texts are kept.
+        Dim messaggi As New List(Of String)
+        Dim t As New Timer With {.Interval = 200}
+        AddHandler t.Tick, Sub()
+                               For Each m As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                   If m.GetType().Name = "MessageBoxForm" Then
+                                       messaggi.Add(CStr(m.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(m)))
+                                       m.DialogResult = DialogResult.Yes : m.Close()
+                                   End If
+                               Next
+                           End Sub
+        t.Start()
+        Try
+            Salvando(Sub() CType(Controllo(f, "Command14"), Button).PerformClick())
+            Application.DoEvents()
+        Finally
+            t.Dispose()
+        End Try
+        ' The sheet question, then the failure of the second row's date only.
+        Assert.Equal(2, messaggi.Count)
+        Assert.Contains("Date", messaggi(1))
+    End Sub
 End Class
