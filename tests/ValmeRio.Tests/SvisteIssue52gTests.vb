@@ -3,7 +3,8 @@ Imports Xunit
 
 ''' <summary>
 ''' Slips of issue 52 in the journal correction form (M_Partitadoppia_errori), whose grid saves an
-''' edited cell of a transaction's line at once (DataGrid2_CellEndEdit).
+''' edited cell of a transaction's line at once (DataGrid2_CellEndEdit), and in the split of a
+''' balance-sheet line across projects (M_Partitadoppia_RipartisciPatr).
 ''' </summary>
 Public Class SvisteIssue52gTests
     Inherits Contabilita
@@ -25,6 +26,28 @@ Public Class SvisteIssue52gTests
     <Fact>
     Public Sub UnNrResSiSalva()
         Assert.Equal("12", Correggi(722, "NrRes", "12", "NrRes"))
+    End Sub
+
+    ''' <summary>Splitting a balance-sheet line of 100 on the credit side (RipartizioneSpese, Command5 >
+    ''' M_Partitadoppia_RipartisciPatr): a credit of 150 typed in is put back to 100 and stays a
+    ''' credit (the debit box was reset instead, which turned the line into a debit of 100).</summary>
+    <Fact>
+    Public Sub UnAvereTroppoGrandeTornaAllImporto()
+        For Each riga In {New Object() {100, 100, 0}, New Object() {200, 0, 100}}
+            Azienda.Sql(Ditta.Db, "insert into partitadoppia (NumeroTransazione, IdSede, DataTransazione, DataReport, IdConto, IdGruppo, IdProgetto, IdProgettoRendiconto, IdValuta, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi, Description, IdSedeCompetenza, IdSedeAmm) values (960, 1, @p0, @p0, @p1, 31, 10000001, 10000001, 1001, @p2, @p3, @p2, @p3, @p4, 1, 1)", New Date(2024, 5, 10), riga(0), riga(1), riga(2), "Deposito")
+        Next
+        Clic(Apri("Avvio_contabilita"), "Command2")
+        Dim r = Azienda.Maschera("RipartizioneSpese")
+        CType(Controllo(r, "Check1"), CheckBox).Checked = True
+        Controllo(r, "Text1").Text = "960"
+        Scegli(r, "DataCombo1", 1)
+        Dim g = CType(Controllo(r, "DataGrid1"), DataGridView)
+        g.CurrentCell = g.Rows.Cast(Of DataGridViewRow).First(Function(x) CInt(x.Cells("idconto").Value) = 100).Cells(0)
+        Clic(r, "Command5")
+        Dim f = Azienda.Maschera("M_Partitadoppia_RipartisciPatr")
+        Controllo(f, "AvereOrigine").Text = "150"
+        Azienda.ModaliChiuse(Sub() Azienda.Evento(Controllo(f, "AvereOrigine"), "OnKeyPress", New KeyPressEventArgs(ChrW(13))))
+        Assert.Equal("0,00 100,00", Controllo(f, "DareOrigine").Text & " " & Controllo(f, "AvereOrigine").Text)
     End Sub
 
     ''' <summary>Opens transaction n (a bank line of 100 and its counter-line) in the correction
