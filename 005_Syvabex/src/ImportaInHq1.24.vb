@@ -131,7 +131,7 @@ Partial Module ImportaInHq1
             Ssql = Ssql & vbCrLf & " OR Exists ( select IdContatto  "
             Ssql = Ssql & vbCrLf & " from [" & DbSource & "].[dbo].[PartitaDoppia]"
             Ssql = Ssql & vbCrLf & " where "
-            Ssql = Ssql & vbCrLf & " IdContatto = [" & DbSource & "].[dbo].[PartitaDoppia].IdContatto"
+            Ssql = Ssql & vbCrLf & " [" & DbSource & "].[dbo].[PartitaDoppia].IdContatto = [" & DbSource & "].[dbo].[contatti].IdContatto"
             Ssql = Ssql & vbCrLf & "))"
             ' The trailing " and " joins this block to the NOT EXISTS clause that always follows.
             ' Each optional block must end with it.
@@ -143,7 +143,7 @@ Partial Module ImportaInHq1
             Ssql = Ssql & vbCrLf & " OR Exists ( select IdContatto  "
             Ssql = Ssql & vbCrLf & " from [" & DbSource & "].[dbo].[PartitaDoppia]"
             Ssql = Ssql & vbCrLf & " where "
-            Ssql = Ssql & vbCrLf & " IdContatto = [" & DbSource & "].[dbo].[PartitaDoppia].IdContatto"
+            Ssql = Ssql & vbCrLf & " [" & DbSource & "].[dbo].[PartitaDoppia].IdContatto = [" & DbSource & "].[dbo].[contatti].IdContatto"
             Ssql = Ssql & vbCrLf & "))"
             Ssql = Ssql & vbCrLf & " and "
         End If
@@ -172,7 +172,7 @@ Partial Module ImportaInHq1
             End If
 
             If F_Coordinamento(Id_SedeGlobale) And Not Id_SedeGlobale = Id_sede Then
-                Ssql = Ssql & vbCrLf & " where idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
+                Ssql = Ssql & vbCrLf & If(Id_SedeGlobale = 1, " and", " where") & " idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
             End If
 
             rrcd0.Open(Ssql, CnS, Adodb.CursorTypeEnum.adOpenKeyset, Adodb.LockTypeEnum.adLockPessimistic)
@@ -193,7 +193,7 @@ Partial Module ImportaInHq1
                 ImportaParziale.ProgressBar1.Value = RdP
             End If
 
-            Do While Not rrcd0.EOF
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
                 Ssql = "select * from "
                 Ssql = Ssql & vbCrLf & " contatti"
                 Ssql = Ssql & vbCrLf & " where "

@@ -63,12 +63,15 @@ Module ImportaInHq1
         If errorImp = True Then
 
             CnS.Open(StringaSynchro)
-            ' This select applies only the idsedelocale > 1 filter. The F_Coordinamento condition
-            ' used by the bulk insert is not added here.
+            ' This select applies the idsedelocale > 1 filter and the F_Coordinamento condition used
+            ' by the bulk insert.
             Ssql = "select * from funzione"
             If Id_SedeGlobale = 1 Then
                 Ssql = Ssql & vbCrLf & " where "
                 Ssql = Ssql & vbCrLf & " idsedelocale > 1 "
+            End If
+            If F_Coordinamento(Id_SedeGlobale) <> VariabiliComuni.Id_sede Then
+                Ssql = Ssql & vbCrLf & If(Id_SedeGlobale = 1, " and ", " where ") & " idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
             End If
             rrcd0.Open(Ssql, CnS, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
@@ -88,7 +91,7 @@ Module ImportaInHq1
                 ImportaParziale.ProgressBar1.Value = ContaProgress
             End If
 
-            Do While rrcd0.EOF = False
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd0.EOF = False
                 Ssql = "select * from "
                 Ssql = Ssql & vbCrLf & " funzione"
                 Ssql = Ssql & vbCrLf & " where "
@@ -108,6 +111,7 @@ Module ImportaInHq1
                 rrcd1!idsedelocale = rrcd0!idsedelocale
 
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
                 ' Wrapping to 0 keeps the accumulated Double from pushing Value past Maximum,
                 ' which ProgressBar rejects with an exception.
@@ -125,11 +129,16 @@ Module ImportaInHq1
         Call AggiornaSynchro(IdSource, "Import in " & DbOut & " Funzioni Staff", "")
         Exit Sub
 
-' Any error shows its message and execution resumes at the next statement. The remaining steps,
-' including AggiornaSynchro, still run.
+' Any error shows its message, closes what is open and ends the import, so AggiornaSynchro does
+' not run.
 errore:
         MsgBox(Err.Description)
-        Resume Next
+        If rrcd1.State = ADODB.ObjectStateEnum.adStateOpen Then
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        If rrcd0.State = ADODB.ObjectStateEnum.adStateOpen Then rrcd0.Close()
+        If CnS.State = ADODB.ObjectStateEnum.adStateOpen Then CnS.Close()
 
     End Sub
     ''' <summary>
@@ -239,7 +248,7 @@ errore:
                 ImportaParziale.ProgressBar1.Value = ContaProgress
             End If
 
-            Do While rrcd0.EOF = False
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd0.EOF = False
                 Ssql = "select * from "
                 Ssql = Ssql & vbCrLf & " gruppicoge"
                 Ssql = Ssql & vbCrLf & " where "
@@ -285,6 +294,7 @@ errore:
                 rrcd1!IDAreaOng = rrcd0!IDAreaOng
 
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
                 If ContaProgress + ContaRecord > ImportaParziale.ProgressBar1.Maximum Then
                     ContaProgress = 0
@@ -381,6 +391,9 @@ errore:
                 Ssql = Ssql & vbCrLf & " where "
                 Ssql = Ssql & vbCrLf & " idsedelocale > 1 "
             End If
+            If F_Coordinamento(Id_SedeGlobale) <> VariabiliComuni.Id_sede Then
+                Ssql = Ssql & vbCrLf & If(Id_SedeGlobale = 1, " and ", " where ") & " idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
+            End If
             rrcd0.Open(Ssql, CnS, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
             If rrcd0.EOF = False Then
@@ -395,7 +408,7 @@ errore:
                 ImportaParziale.ProgressBar1.Value = ContaProgress
             End If
 
-            Do While rrcd0.EOF = False
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd0.EOF = False
                 Ssql = "select * from "
                 Ssql = Ssql & vbCrLf & " indirizzomail"
                 Ssql = Ssql & vbCrLf & " where "
@@ -421,6 +434,7 @@ errore:
                 rrcd1!idprogetto = rrcd0!idprogetto
 
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
                 If ContaProgress + ContaRecord > ImportaParziale.ProgressBar1.Maximum Then
                     ContaProgress = 0

@@ -61,6 +61,9 @@ Partial Module ImportaInHq1
                 Ssql = Ssql & vbCrLf & " where "
                 Ssql = Ssql & vbCrLf & " idsedelocale > 1 "
             End If
+            If F_Coordinamento(Id_SedeGlobale) And Not Id_SedeGlobale = Id_sede Then
+                Ssql = Ssql & vbCrLf & If(Id_SedeGlobale = 1, " and ", " where ") & " idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
+            End If
             rrcd0.Open(Ssql, CnS, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             Dim v1 As Double
             Dim v2 As Double
@@ -79,7 +82,7 @@ Partial Module ImportaInHq1
                 rrcd0.MoveFirst()
                 ImportaParziale.ProgressBar1.Value = v2
             End If
-            Do While Not rrcd0.EOF
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
                 Ssql = "select * from "
                 Ssql = Ssql & vbCrLf & " info_amministrative"
                 Ssql = Ssql & vbCrLf & " where "
@@ -99,6 +102,7 @@ Partial Module ImportaInHq1
                 rrcd1.Fields("ComodoAutoNumberSede").Value = rrcd0.Fields("ComodoAutoNumberSede").Value
                 rrcd1.Fields("idsedelocale").Value = rrcd0.Fields("idsedelocale").Value
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
                 ' Wrapping to 0 keeps Value within Maximum, because a ProgressBar rejects a Value
                 ' above Maximum.
@@ -155,7 +159,7 @@ Resume Next
                 rrcd0.MoveFirst()
                 ImportaParziale.ProgressBar1.Value = v2
             End If
-            Do While Not rrcd0.EOF
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
                 Ssql = "select * from "
                 Ssql = Ssql & vbCrLf & " NaturaServizi"
                 Ssql = Ssql & vbCrLf & " where "
@@ -170,6 +174,7 @@ Resume Next
                 End If
                 rrcd1.Fields("descrizione").Value = rrcd0.Fields("descrizione").Value
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
                 If v2 + v1 > ImportaParziale.ProgressBar1.Maximum Then v2 = 0
                 v2 = v2 + v1
@@ -230,7 +235,7 @@ Resume Next
                 rrcd0.MoveFirst()
                 ImportaParziale.ProgressBar1.Value = v2
             End If
-            Do While Not rrcd0.EOF
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
                 Ssql = "select * from "
                 Ssql = Ssql & vbCrLf & " NotaDescrizone"
                 Ssql = Ssql & vbCrLf & " where "
@@ -242,6 +247,7 @@ Resume Next
                 rrcd1.Fields("IDNota").Value = rrcd0.Fields("IDNota").Value
                 rrcd1.Fields("descrizione").Value = rrcd0.Fields("descrizione").Value
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
                 If v2 + v1 > ImportaParziale.ProgressBar1.Maximum Then v2 = 0
                 v2 = v2 + v1
@@ -321,7 +327,7 @@ Resume Next
                 rrcd0.MoveFirst()
                 ImportaParziale.ProgressBar1.Value = v2
             End If
-            Do While Not rrcd0.EOF
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
                 Ssql = "select * from "
                 Ssql = Ssql & vbCrLf & " NotaDettaglio"
                 Ssql = Ssql & vbCrLf & " where "
@@ -342,6 +348,7 @@ Resume Next
                 rrcd1.Fields("TassoCambio").Value = rrcd0.Fields("TassoCambio").Value
                 rrcd1.Fields("IdNotaDettaglio").Value = rrcd0.Fields("IdNotaDettaglio").Value
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
                 If v2 + v1 > ImportaParziale.ProgressBar1.Maximum Then v2 = 0
                 v2 = v2 + v1
@@ -355,7 +362,12 @@ Resume Next
 Exit Sub
 errori:
         MsgBox(Err.Description)
-Resume Next
+        If rrcd1.State = ADODB.ObjectStateEnum.adStateOpen Then
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        If rrcd0.State = ADODB.ObjectStateEnum.adStateOpen Then rrcd0.Close()
+        If CnS.State = ADODB.ObjectStateEnum.adStateOpen Then CnS.Close()
 
     End Sub
 

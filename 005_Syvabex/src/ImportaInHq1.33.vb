@@ -137,7 +137,7 @@ Partial Module ImportaInHq1
                 rrcd0.MoveFirst()
                 ImportaParziale.ProgressBar1.Value = I
             End If
-            Do While Not rrcd0.EOF
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
                 Ssql = "select * from "
                 Ssql = Ssql & vbCrLf & " NotaIntestazione"
                 Ssql = Ssql & vbCrLf & " where "
@@ -188,6 +188,7 @@ Partial Module ImportaInHq1
                 rrcd1.Fields("IdAttivita").Value = rrcd0.Fields("IdAttivita").Value
                 rrcd1.Fields("IdOrdine").Value = rrcd0.Fields("IdOrdine").Value
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 ' rrcd1 is reopened for every source row, so it must be closed before the next
                 ' Open.
                 rrcd1.Close()
@@ -215,7 +216,12 @@ Partial Module ImportaInHq1
         Exit Sub
 ERR_NotaIntestazione:
         MsgBox(Err.Description)
-        Resume Next
+        If rrcd1.State = ADODB.ObjectStateEnum.adStateOpen Then
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        If rrcd0.State = ADODB.ObjectStateEnum.adStateOpen Then rrcd0.Close()
+        If CnS.State = ADODB.ObjectStateEnum.adStateOpen Then CnS.Close()
     End Sub
     ''' <summary>
     ''' Copies flat-fee debit notes from DbSource into DbOut. After the bulk insert, the row-by-row
@@ -310,7 +316,7 @@ ERR_NotaIntestazione:
             Ssql = Ssql & vbCrLf & " idsedelocale > 1 "
         End If
         If F_Coordinamento(Id_SedeGlobale) And (Not Id_SedeGlobale = Id_sede) Then
-            Ssql = Ssql & vbCrLf & " where idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
+            Ssql = Ssql & vbCrLf & If(Id_SedeGlobale = 1, " and", " where") & " idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
         End If
         rrcd0.Open(Ssql, CnS, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If Not rrcd0.EOF Then
@@ -323,7 +329,7 @@ ERR_NotaIntestazione:
             rrcd0.MoveFirst()
             ImportaParziale.ProgressBar1.Value = I
         End If
-        Do While Not rrcd0.EOF
+        Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
             Ssql = "select * from "
             Ssql = Ssql & vbCrLf & " NoteDiDebito"
             Ssql = Ssql & vbCrLf & " where "
@@ -353,6 +359,7 @@ ERR_NotaIntestazione:
             rrcd1.Fields("IdGruppo").Value = rrcd0.Fields("IdGruppo").Value
             rrcd1.Fields("IdProgettoAdmin").Value = rrcd0.Fields("IdProgettoAdmin").Value
             rrcd1.Update()
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
             rrcd1.Close()
 
             ' Same wrap-around as for headers, which keeps Value within Maximum.

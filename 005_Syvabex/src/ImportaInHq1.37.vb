@@ -70,7 +70,7 @@ Partial Module ImportaInHq1
                 ImportaParziale.ProgressBar1.Value = PercImp
             End If
             ' With no rows the loop is skipped and the progress bar is left as it was.
-            Do While rrcd0.EOF = False
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd0.EOF = False
 
                 Ssql = "select * from "
                 Ssql = Ssql & vbCrLf & " PartitaDoppiaRipartizioni"
@@ -94,6 +94,7 @@ Partial Module ImportaInHq1
                 rrcd1!IdSedeOrigine = rrcd0!IdSedeOrigine
 
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
                 ' The bar's Value may not go above Maximum, so the running total starts again at
                 ' zero before it would pass it. Rounding makes this matter: 3 rows on a Maximum of
@@ -178,7 +179,7 @@ errori:
             Ssql = Ssql & vbCrLf & " and "
         End If
         Ssql = Ssql & vbCrLf & " NOT Exists ( select ComodoAutoNumberSede  "
-        Ssql = Ssql & vbCrLf & " from [" & DbOut & "].[dbo].[PercipientiTesta]"
+        Ssql = Ssql & vbCrLf & " from [" & DbOut & "].[dbo].[PercipientiDettaglio]"
         Ssql = Ssql & vbCrLf & " where "
         Ssql = Ssql & vbCrLf & " ComodoAutoNumberSede = [" & DbSource & "].[dbo].[PercipientiDettaglio].ComodoAutoNumberSede"
         Ssql = Ssql & vbCrLf & ")"
@@ -191,6 +192,9 @@ errori:
             If Id_SedeGlobale = 1 Then
                 Ssql = Ssql & vbCrLf & " where "
                 Ssql = Ssql & vbCrLf & " idsedelocale > 1 "
+            End If
+            If F_Coordinamento(Id_SedeGlobale) And Id_SedeGlobale <> Id_sede Then
+                Ssql = Ssql & vbCrLf & If(Id_SedeGlobale = 1, " and ", " where ") & " idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
             End If
 
             rrcd0.Open(Ssql, CnS, 1, 2)
@@ -205,7 +209,7 @@ errori:
                 rrcd0.MoveFirst()
                 ImportaParziale.ProgressBar1.Value = PercImp
             End If
-            Do While rrcd0.EOF = False
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd0.EOF = False
 
                 Ssql = "select * from "
                 Ssql = Ssql & vbCrLf & " PercipientiDettaglio"
@@ -239,6 +243,7 @@ errori:
                 rrcd1!IdProgettoAdmin = rrcd0!IdProgettoAdmin
 
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
                 If (PercImp + IncPerc) > ImportaParziale.ProgressBar1.Maximum Then
                     PercImp = 0
@@ -313,7 +318,7 @@ errori:
                 Ssql = Ssql & vbCrLf & " idsedelocale > 1 "
             End If
             If F_Coordinamento(Id_SedeGlobale) And Id_SedeGlobale <> Id_sede Then
-                Ssql = Ssql & vbCrLf & " where idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
+                Ssql = Ssql & vbCrLf & If(Id_SedeGlobale = 1, " and", " where") & " idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
             End If
 
             rrcd0.Open(Ssql, CnS, 1, 2)
@@ -328,7 +333,7 @@ errori:
                 rrcd0.MoveFirst()
                 ImportaParziale.ProgressBar1.Value = PercImp
             End If
-            Do While rrcd0.EOF = False
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd0.EOF = False
 
                 Ssql = "select * from "
                 Ssql = Ssql & vbCrLf & " PercipientiIrpef"
@@ -350,6 +355,7 @@ errori:
                 rrcd1!idsedelocale = rrcd0!idsedelocale
 
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
                 If (PercImp + IncPerc) > ImportaParziale.ProgressBar1.Maximum Then
                     PercImp = 0

@@ -41,8 +41,8 @@ Partial Module ImportaInHq1
             Ssql = Ssql & vbCrLf & " and "
         End If
         ' Each optional clause ends in " and ", so this condition always completes the WHERE.
-        ' Branches are listed by dataTransazione, while rows are copied by DataPercipienti.
-        Ssql = Ssql & vbCrLf & " dataTransazione  > " & StringaData(F_DataBilancio)
+        ' Branches are listed by DataPercipienti, the same column the rows are copied by.
+        Ssql = Ssql & vbCrLf & " DataPercipienti  > " & StringaData(F_DataBilancio)
         Ssql = Ssql & vbCrLf & " group by idsedelocale "
         rrcd0.Open(Ssql, CnS, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         NumInd = 0
@@ -59,7 +59,7 @@ Partial Module ImportaInHq1
             rrcd0.MoveNext()
         End If
 
-        While Not rrcd0.EOF
+        While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
             NumInd = NumInd + 1
             ReDim Preserve arrInd(NumInd)
             arrInd(NumInd) = rrcd0!idsedelocale.Value
@@ -216,7 +216,7 @@ Partial Module ImportaInHq1
                     rrcd0.MoveFirst()
                     ImportaParziale.ProgressBar1.Value = IncP
                 End If
-                Do While Not rrcd0.EOF
+                Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
                     Ssql = "select * from "
                     Ssql = Ssql & vbCrLf & " PercipientiTesta"
                     Ssql = Ssql & vbCrLf & " where "
@@ -276,6 +276,7 @@ Partial Module ImportaInHq1
                     rrcd1!OneriOng4.Value = rrcd0!OneriOng4.Value
 
                     rrcd1.Update()
+                    If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                     rrcd1.Close()
                     ' The bar wraps to 0 before passing Maximum, because the progress bar raises
                     ' an error for a Value above Maximum and the summed Double step can overshoot

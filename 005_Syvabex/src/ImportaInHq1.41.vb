@@ -199,7 +199,7 @@ Partial Module ImportaInHq1
             End If
 
 
-            Do While rrcd0.EOF = False
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd0.EOF = False
                 Ssql = "select * from "
                 Ssql = Ssql & vbCrLf & " PrevisionaleAnno"
                 Ssql = Ssql & vbCrLf & " where "
@@ -246,10 +246,26 @@ Partial Module ImportaInHq1
                 rrcd1.Fields("Successivo").Value = rrcd0.Fields("Successivo").Value
                 rrcd1.Fields("IdRisorsa").Value = rrcd0.Fields("IdRisorsa").Value
                 rrcd1.Fields("IdSedeCompetenza").Value = rrcd0.Fields("IdSedeCompetenza").Value
+                rrcd1.Fields("IdContoRec").Value = rrcd0.Fields("IdContoRec").Value
+                rrcd1.Fields("SpeseP").Value = rrcd0.Fields("SpeseP").Value
+                rrcd1.Fields("Spese1").Value = rrcd0.Fields("Spese1").Value
+                rrcd1.Fields("Spese2").Value = rrcd0.Fields("Spese2").Value
+                rrcd1.Fields("Spese3").Value = rrcd0.Fields("Spese3").Value
+                rrcd1.Fields("Spese4").Value = rrcd0.Fields("Spese4").Value
+                rrcd1.Fields("Spese5").Value = rrcd0.Fields("Spese5").Value
+                rrcd1.Fields("Spese6").Value = rrcd0.Fields("Spese6").Value
+                rrcd1.Fields("Spese7").Value = rrcd0.Fields("Spese7").Value
+                rrcd1.Fields("Spese8").Value = rrcd0.Fields("Spese8").Value
+                rrcd1.Fields("Spese9").Value = rrcd0.Fields("Spese9").Value
+                rrcd1.Fields("Spese10").Value = rrcd0.Fields("Spese10").Value
+                rrcd1.Fields("Spese11").Value = rrcd0.Fields("Spese11").Value
+                rrcd1.Fields("Spese12").Value = rrcd0.Fields("Spese12").Value
+                rrcd1.Fields("SpeseD").Value = rrcd0.Fields("SpeseD").Value
 
                 ' The target recordset is closed on every pass because it is reopened with the
                 ' next row's key.
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
 
                 ' This wraps to zero instead of passing Maximum, so Value never goes out of the
@@ -424,7 +440,7 @@ errori:
             End If
 
 
-            Do While rrcd0.EOF = False
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd0.EOF = False
                 Ssql = "select * from "
                 Ssql = Ssql & vbCrLf & " PrevisionaleDebiti"
                 Ssql = Ssql & vbCrLf & " where "
@@ -472,6 +488,7 @@ errori:
 
 
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
 
 

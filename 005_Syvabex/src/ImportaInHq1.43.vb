@@ -252,7 +252,7 @@ Partial Module ImportaInHq1
 
         segno = F_Coordinamento(Id_SedeGlobale)
 
-        If segno And Not Id_SedeGlobale = Id_sede Then
+        If segno And Not Id_SedeGlobale = Id_sede And Not Id_SedeGlobale = 1 Then
             Ssql = Ssql & vbCrLf & " where idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
         End If
 
@@ -272,7 +272,7 @@ Partial Module ImportaInHq1
             rrcd0.MoveFirst()
             ImportaParziale.ProgressBar1.Value = Perc
         End If
-        Do While Not rrcd0.EOF
+        Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
 
 
             Ssql = "select * from "
@@ -368,10 +368,12 @@ Partial Module ImportaInHq1
             If Not IsDBNull(rrcd0!DateReportLocked.Value) Then
                 If Not IsDBNull(rrcd1!DateReportLocked.Value) Then
                     If CDate(rrcd1!DateReportLocked) < CDate(rrcd0!DateReportLocked) Then
+                        AggiornaLggReportLocked(CDbl(rrcd0!id), CDate(rrcd1!DateReportLocked), CDate(rrcd0!DateReportLocked), DbOut, DbSource)
                         rrcd1!DateReportLocked = rrcd0!DateReportLocked
                     End If
                 Else
                     If Not IsDBNull(rrcd0!DateReportLocked) Then
+                        AggiornaLggReportLocked(CDbl(rrcd0!id), F_DataMinProgetto(CDbl(rrcd0!id)), CDate(rrcd0!DateReportLocked), DbOut, DbSource)
                         rrcd1!DateReportLocked = rrcd0!DateReportLocked
                     End If
                 End If
@@ -379,6 +381,7 @@ Partial Module ImportaInHq1
 
             ' This commits the AddNew row as well as any lock date change.
             rrcd1.Update()
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
 
             rrcd1.Close()
 
@@ -410,7 +413,7 @@ Partial Module ImportaInHq1
         Dim DataLoad As Date
         Dim DataMinProgetto As Date
         Dim IdProgetto As Double
-        Do While Not rrcd0.EOF
+        Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
 
 
             DataLoad = rrcd0!DateReportLocked
@@ -423,7 +426,8 @@ Partial Module ImportaInHq1
 
 
             rrcd1.Open(Ssql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
-
+            Dim Trovato As Boolean = Not rrcd1.EOF
+            Dim DclNull As Boolean = False
 
             If Not rrcd1.EOF Then
                 If Not IsDBNull(rrcd1!DateReportLocked) Then
@@ -434,17 +438,20 @@ Partial Module ImportaInHq1
                         rrcd1!DateReportLocked = rrcd0!DateReportLocked
                     End If
                 Else
+                    DclNull = True
                     rrcd1!DateReportLocked = rrcd0!DateReportLocked
                 End If
+                'Puntellamento sull'update()
+                rrcd1.Update()
             End If
-            'Puntellamento sull'update()
-            rrcd1.Update()
 
-            IdProgetto = rrcd1!ID
+            ' The ID is read from the source record, which matches the destination ID.
+            IdProgetto = rrcd0!id
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
             rrcd1.Close()
             'DataMinore
-            If Not IsDBNull(DataLoad) Then
-                If IsDBNull(DataMinProgetto) Then
+            If Trovato Then
+                If DclNull Then
                     DataMinProgetto = F_DataMinProgetto(IdProgetto)
                     AggiornaLggReportLocked(IdProgetto, DataMinProgetto, DataLoad, DbOut, DbSource)
                 Else

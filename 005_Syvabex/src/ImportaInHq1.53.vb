@@ -33,12 +33,13 @@ Partial Module ImportaInHq1
         ' A coordination site that is itself the global site reads every row. Any other
         ' coordination site skips its own rows and the headquarters rows.
         If F_Coordinamento(Id_SedeGlobale) And Id_sede = Id_SedeGlobale Then
-        ElseIf F_Coordinamento(Id_SedeGlobale) And Not (Id_sede = Id_SedeGlobale) Then
+        ElseIf F_Coordinamento(Id_SedeGlobale) And Not (Id_sede = Id_SedeGlobale) And Id_SedeGlobale <> 1 Then
             Ssql = Ssql & vbCrLf & " where "
             Ssql = Ssql & vbCrLf & " idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
         End If
 
         rrcd0.Open(Ssql, CnS, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+        If rrcd0.State = ADODB.ObjectStateEnum.adStateClosed Then CnS.Close() : Exit Sub
 
         If Not rrcd0.EOF Then
             ImportaParziale.Comunica.Text = "valute"
@@ -116,6 +117,7 @@ Partial Module ImportaInHq1
             End If
 
             rrcd1.Update()
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
             rrcd1.Close()
 
             ' The progress value wraps to 0 before it can pass Maximum, because the progress bar

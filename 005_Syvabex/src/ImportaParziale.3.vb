@@ -7,6 +7,8 @@ Partial Class ImportaParziale
 
     Dim PosStart1 As Double
     Dim PosDgv1 As Double
+    ' The grid whose scroll position and current row PosStart1 and PosDgv1 hold.
+    Dim PosDaGrid As DataGridView
 
     ''' <summary>
     ''' Runs the full import of field-office data into the main database. Errors after the handler
@@ -314,6 +316,7 @@ errDett:
         On Error Resume Next
         PosStart1 = DataGrid1.FirstDisplayedScrollingRowIndex
         PosDgv1 = DataGrid1.CurrentRow.Index
+        PosDaGrid = DataGrid1
         On Error Resume Next
 
         Dim id As Double
@@ -326,6 +329,7 @@ errDett:
         ' The import is offered only when the row's Budget cell has a value.
         If IsNt(idBudget) = False Then
             If MsgBox("Vuoi importare il budget del progetto " & DataGrid1.Rows.Item(DataGrid1.CurrentRow.Index).Cells("descrizione").Value & " ?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
+                Err.Clear()
                 cn_Synchro.Open(StringaSynchro)
 
                 With DataGrid1.Rows.Item(DataGrid1.CurrentRow.Index).Cells("id")
@@ -337,8 +341,12 @@ errDett:
                 End With
                 cn_Synchro.Close()
 
-                Call AggRiepBudget(id)
-                Call Ridimensiona()
+                If Err.Number <> 0 Then
+                    MsgBox(Err.Description)
+                Else
+                    Call AggRiepBudget(id)
+                    Call Ridimensiona()
+                End If
             End If
         End If
 

@@ -187,7 +187,7 @@ errori:
             sSql = sSql & vbCrLf & " idsedelocale > 1"
         End If
         If Is_Coordinamento = True And Id_SedeGlobale <> Id_sede Then
-            sSql = sSql & vbCrLf & " where idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
+            sSql = sSql & vbCrLf & If(Id_SedeGlobale = 1, " and", " where") & " idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
         End If
         rrcd0.Open(sSql, CnS, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If Not rrcd0.EOF Then
@@ -202,7 +202,7 @@ errori:
             ImportaParziale.ProgressBar1.Value = ValoreBarra
         End If
 
-        Do Until rrcd0.EOF
+        Do Until rrcd0.State <> ADODB.ObjectStateEnum.adStateOpen OrElse rrcd0.EOF
 
             'CONTROLLO CHE L'ARTICOLO NON SIA PRESENTE
 
@@ -286,7 +286,7 @@ errori:
                 ImportaParziale.ProgressBar1.Value = ValoreBarra
             End If
 
-            Do Until rrcd0.EOF
+            Do Until rrcd0.State <> ADODB.ObjectStateEnum.adStateOpen OrElse rrcd0.EOF
 
                 'CONTROLLO CHE L'ARTICOLO NON SIA PRESENTE
 

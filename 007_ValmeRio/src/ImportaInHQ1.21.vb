@@ -100,7 +100,7 @@ Partial Module ImportaInHq1
             If Is_Coordinamento = True Then
                 If Id_SedeGlobale <> Id_sede Then
                     'SEDE SORGENTE LOCALE SE COORDINAMENTO
-                    sSql = sSql & vbCrLf & " where idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
+                    sSql = sSql & vbCrLf & If(Id_SedeGlobale = 1, " and", " where") & " idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
                 End If
             End If
             ' A keyset cursor, followed by MoveLast, gives a usable RecordCount. A forward-only
@@ -121,7 +121,7 @@ Partial Module ImportaInHq1
             End If
 
             ' If the source is empty the loop is skipped, and K and Avanzamento stay 0.
-            Do While rrcd0.EOF = False
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd0.EOF = False
                 sSql = "select * from "
                 sSql = sSql & vbCrLf & " CondizioniPagamento"
                 sSql = sSql & vbCrLf & " where "
@@ -251,7 +251,7 @@ errorHandler:
         If Is_Coordinamento = True Then
             If Id_SedeGlobale <> Id_sede Then
                 'SEDE SORGENTE LOCALE SE COORDINAMENTO
-                sSql = sSql & vbCrLf & " where idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
+                sSql = sSql & vbCrLf & If(Id_SedeGlobale = 1, " and", " where") & " idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
             End If
         End If
         rrcd0.Open(sSql, CnS, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
@@ -266,7 +266,7 @@ errorHandler:
             ImportaParziale.ProgressBar1.Value = CInt(K)
         End If
 
-        Do While rrcd0.EOF = False
+        Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd0.EOF = False
             sSql = "select * from "
             sSql = sSql & vbCrLf & " CondizioniPagamentoDecorrenza"
             sSql = sSql & vbCrLf & " where "

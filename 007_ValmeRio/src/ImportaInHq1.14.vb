@@ -145,7 +145,7 @@ Partial Module ImportaInHq1
             rrcd0.MoveFirst()
             ImportaParziale.ProgressBar1.Value = ti
         End If
-        Do While rrcd0.EOF = False
+        Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd0.EOF = False
             sSql = "select * from "
             sSql = sSql & vbCrLf & " BustePagaIrpef"
 
@@ -317,7 +317,14 @@ ERR_DB:
         Exit Sub
 ERR_DB:
         MsgBox(Err.Description)
-        Resume Next
+        Resume ERR_CHIUDI
+ERR_CHIUDI:
+        On Error Resume Next
+        rrcd1.CancelUpdate()
+        rrcd1.Close()
+        rrcd0.Close()
+        rrcd3.Close()
+        CnS.Close()
 
     End Sub
 

@@ -82,7 +82,7 @@ Partial Module ImportaInHq1
             End If
 
             If Is_Coordinamento And Id_sedeglobale <> Id_sede Then
-                sSql = sSql & vbCrLf & " where idsedelocale > 1 and not idsedelocale = " & Id_sedeglobale
+                sSql = sSql & vbCrLf & If(Id_sedeglobale = 1, " and", " where") & " idsedelocale > 1 and not idsedelocale = " & Id_sedeglobale
             End If
 
 
@@ -108,7 +108,7 @@ Partial Module ImportaInHq1
                 ImportaParziale.ProgressBar1.Value = CInt(Avanza)
             End If
 
-            Do Until rrcd0.EOF
+            Do Until rrcd0.State <> ADODB.ObjectStateEnum.adStateOpen OrElse rrcd0.EOF
 
 
                 sSql = "select * from "
@@ -240,7 +240,7 @@ errori:
                 ImportaParziale.ProgressBar1.Value = CInt(Avanza)
             End If
 
-            Do Until rrcd0.EOF
+            Do Until rrcd0.State <> ADODB.ObjectStateEnum.adStateOpen OrElse rrcd0.EOF
 
 
                 sSql = "select * from "

@@ -65,7 +65,7 @@ Partial Module ImportaInHq1
                 rrcd0.MoveFirst()
                 ImportaParziale.ProgressBar1.Value = Avanzamento
             End If
-            Do While Not rrcd0.EOF
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
                 sSql = "select * from "
                 sSql = sSql & vbCrLf & " ContiBadge"
                 sSql = sSql & vbCrLf & " where "
@@ -203,8 +203,7 @@ errd:
         If Id_SedeGlobale = 1 Then
             sSql = sSql & vbCrLf & " where "
             sSql = sSql & vbCrLf & " idsedelocale > 1"
-        End If
-        If Is_Coordinamento And Not (Id_SedeGlobale = Id_sede) Then
+        ElseIf Is_Coordinamento And Not (Id_SedeGlobale = Id_sede) Then
             sSql = sSql & vbCrLf & " where idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
         End If
 
@@ -219,7 +218,7 @@ errd:
             rrcd0.MoveFirst()
             ImportaParziale.ProgressBar1.Value = Avanzamento
         End If
-        Do While Not rrcd0.EOF
+        Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
             sSql = "select * from "
             sSql = sSql & vbCrLf & " ContiForfait"
             sSql = sSql & vbCrLf & " where "
@@ -365,7 +364,7 @@ errd:
                 rrcd0.MoveFirst()
                 ImportaParziale.ProgressBar1.Value = Avanzamento
             End If
-            Do While Not rrcd0.EOF
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
                 sSql = "select * from "
                 sSql = sSql & vbCrLf & " ContiOneriStruttura"
                 sSql = sSql & vbCrLf & " where "

@@ -15,14 +15,14 @@ Partial Module ImportaInHq1
         sql = "Delete FROM  Finanziatore WHERE  " &
        "(SELECT   COUNT(idFinanziatore) AS Conta"
         sql = sql & vbCrLf & " FROM finanziatore AS F" &
-        vbCrLf & " WHERE (idFinanziatore = Finanziatore.idFinanziatore)) > 1 "
-        ' Every copy of a repeated idFinanziatore is deleted, none is kept, so such funders only
-        ' come back through the later insert and loop.
+        vbCrLf & " WHERE (idFinanziatore = Finanziatore.idFinanziatore) AND (IdFinanziatoreComodo < Finanziatore.IdFinanziatoreComodo)) > 0 "
+        ' The copy of a repeated idFinanziatore with the lowest IdFinanziatoreComodo is kept and the
+        ' other copies are deleted.
         cn.Execute(sql)
         sql = "Delete FROM  [" & DbSource & "].[dbo].[finanziatore] WHERE  " &
        "(SELECT   COUNT(idFinanziatore) AS Conta"
         sql = sql & vbCrLf & " FROM [" & DbSource & "].[dbo].[finanziatore] AS F" &
-        vbCrLf & " WHERE (idFinanziatore = Finanziatore.idFinanziatore)) > 1 "
+        vbCrLf & " WHERE (idFinanziatore = Finanziatore.idFinanziatore) AND (IdFinanziatoreComodo < Finanziatore.IdFinanziatoreComodo)) > 0 "
         cn_Synchro.Execute(sql)
 
         ' fine togliere duplicati
@@ -94,7 +94,8 @@ Partial Module ImportaInHq1
         End If
 
         If Is_Coordinamento = True And Id_SedeGlobale <> Id_sede Then
-            sSql = sSql & vbCrLf & " where idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
+            If Id_SedeGlobale = 1 Then sSql = sSql & vbCrLf & " and " Else sSql = sSql & vbCrLf & " where "
+            sSql = sSql & vbCrLf & " idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
         End If
         rrcd0.Open(sSql, CnS, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         If Not rrcd0.EOF Then
@@ -110,7 +111,7 @@ Partial Module ImportaInHq1
             ImportaParziale.ProgressBar1.Value = sk
         End If
         ' On an empty source the loop is skipped and the progress bar keeps its earlier state.
-        Do While Not rrcd0.EOF
+        Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
             sSql = "select * from "
             sSql = sSql & vbCrLf & " finanziatore"
             sSql = sSql & vbCrLf & " where "
@@ -130,6 +131,7 @@ Partial Module ImportaInHq1
             rrcd1!ComodoAutoNumberSede = rrcd0!ComodoAutoNumberSede
             rrcd1!idsedelocale = rrcd0!idsedelocale
             rrcd1.Update()
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
             rrcd1.Close()
 
             ' The Double step can add up past Maximum. Restarting from 0 keeps Value within the
@@ -200,10 +202,13 @@ errori:
         If errorImp = True Then
             CnS.Open(StringaSynchro)
             sSql = "select * from funzione"
-            ' Only the Id_SedeGlobale = 1 filter is applied to this recordset.
+            ' The same Id_SedeGlobale = 1 and coordination filters as the bulk insert are applied.
             If Id_SedeGlobale = 1 Then
                 sSql = sSql & vbCrLf & " where "
                 sSql = sSql & vbCrLf & " idsedelocale > 1 "
+            End If
+            If Is_Coordinamento = True And Id_SedeGlobale <> Id_sede Then
+                sSql = sSql & vbCrLf & If(Id_SedeGlobale = 1, " and ", " where ") & " idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
             End If
             rrcd0.Open(sSql, CnS, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
             If Not rrcd0.EOF Then
@@ -242,6 +247,11 @@ errori:
         Exit Sub
 errori:
         MsgBox(Err.Description)
-        Resume Next
+        If rrcd1.State = ObjectStateEnum.adStateOpen Then
+            If rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        If rrcd0.State = ObjectStateEnum.adStateOpen Then rrcd0.Close()
+        If CnS.State = ObjectStateEnum.adStateOpen Then CnS.Close()
     End Sub
 End Module

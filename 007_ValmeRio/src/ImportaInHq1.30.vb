@@ -96,6 +96,9 @@ Partial Module ImportaInHq1
 				sSql = sSql & vbCrLf & " where "
 				sSql = sSql & vbCrLf & " idsedelocale > 1 "
 			End If
+			If Is_Coordinamento = True And Id_SedeGlobale <> Id_sede Then
+				sSql = sSql & vbCrLf & If(Id_SedeGlobale = 1, " and ", " where ") & " idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
+			End If
 			
 			rrcd0.Open(sSql, CnS, 1, 2)
 			If rrcd0.EOF = False Then
@@ -110,7 +113,7 @@ Partial Module ImportaInHq1
 				rrcd0.MoveFirst()
 				ImportaParziale.ProgressBar1.Value = Prog
 			End If
-			Do While rrcd0.EOF = False
+			Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd0.EOF = False
 				sSql = "select * from "
 				sSql = sSql & vbCrLf & " gruppicoge"
 				sSql = sSql & vbCrLf & " where "
@@ -147,6 +150,7 @@ Partial Module ImportaInHq1
 				
 				
 				rrcd1.Update()
+				If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
 				rrcd1.Close()
 				' The bar wraps to 0 instead of going past Maximum, because a Value outside the
 				' bar's range would raise an error.
@@ -173,7 +177,7 @@ Partial Module ImportaInHq1
 		sSql = sSql & vbCrLf & " WHERE NOT  (Select IdGruppi   "
 		sSql = sSql & vbCrLf & " from [" & DbSource & "].[dbo].[gruppicoge]"
 		sSql = sSql & vbCrLf & " where IdGruppo =  [" & DbOut & "].[dbo].[gruppicoge].[IdGruppo]) IS NULL"
-		Call SalvaInTxtComando(sql)
+		Call SalvaInTxtComando(sSql)
 		
 		CreaEseguiSpImport(sSql)
 		sSql = "UPDATE [" & DbOut & "].[dbo].[gruppicoge] SET"

@@ -52,7 +52,7 @@ Partial Module ImportaInHq1
                 rrcd0.MoveFirst()
                 ImportaParziale.ProgressBar1.Value = ValoreProgress
             End If
-            Do While Not rrcd0.EOF
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
                 sSql = "select * from "
                 sSql = sSql & vbCrLf & " PartitaDoppiaRipartizioni"
                 sSql = sSql & vbCrLf & " where "
@@ -69,6 +69,7 @@ Partial Module ImportaInHq1
                 rrcd1.Fields("NumeroTransazioneOrigine").Value = rrcd0.Fields("NumeroTransazioneOrigine").Value
                 rrcd1.Fields("IdSedeOrigine").Value = rrcd0.Fields("IdSedeOrigine").Value
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
                 If ValoreProgress + Avanzamento > ImportaParziale.ProgressBar1.Maximum Then
                     ValoreProgress = 0
@@ -146,7 +147,7 @@ errHandler:
         End If
 
         sSql = sSql & vbCrLf & " NOT Exists ( select ComodoAutoNumberSede  "
-        sSql = sSql & vbCrLf & " from [" & DbOut & "].[dbo].[PercipientiTesta]"
+        sSql = sSql & vbCrLf & " from [" & DbOut & "].[dbo].[PercipientiDettaglio]"
         sSql = sSql & vbCrLf & " where "
         sSql = sSql & vbCrLf & " ComodoAutoNumberSede = [" & DbSource & "].[dbo].[PercipientiDettaglio].ComodoAutoNumberSede"
         sSql = sSql & vbCrLf & ")"
@@ -163,6 +164,9 @@ errHandler:
                 sSql = sSql & vbCrLf & " idsedelocale > 1 "
 
             End If
+            If Is_Coordinamento And Not (Id_SedeGlobale = Id_sede) Then
+                sSql = sSql & vbCrLf & If(Id_SedeGlobale = 1, " and", " where") & " idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
+            End If
 
             rrcd0.Open(sSql, CnS, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
             If Not rrcd0.EOF Then
@@ -175,7 +179,7 @@ errHandler:
                 rrcd0.MoveFirst()
                 ImportaParziale.ProgressBar1.Value = ValoreProgress
             End If
-            Do While Not rrcd0.EOF
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
                 sSql = "select * from "
                 sSql = sSql & vbCrLf & " PercipientiDettaglio"
                 sSql = sSql & vbCrLf & " where "
@@ -203,6 +207,7 @@ errHandler:
                 rrcd1.Fields("idconto1").Value = rrcd0.Fields("idconto1").Value
                 rrcd1.Fields("IdProgettoAdmin").Value = rrcd0.Fields("IdProgettoAdmin").Value
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
                 If ValoreProgress + Avanzamento > ImportaParziale.ProgressBar1.Maximum Then
                     ValoreProgress = 0
@@ -277,7 +282,7 @@ errHandler:
             End If
 
             If Is_Coordinamento And Not (Id_SedeGlobale = Id_sede) Then
-                sSql = sSql & vbCrLf & " where idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
+                sSql = sSql & vbCrLf & If(Id_SedeGlobale = 1, " and", " where") & " idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
             End If
             rrcd0.Open(sSql, CnS, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
             If Not rrcd0.EOF Then
@@ -290,7 +295,7 @@ errHandler:
                 rrcd0.MoveFirst()
                 ImportaParziale.ProgressBar1.Value = ValoreProgress
             End If
-            Do While Not rrcd0.EOF
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
 
                 sSql = "select * from "
                 sSql = sSql & vbCrLf & " PercipientiIrpef"
@@ -309,6 +314,7 @@ errHandler:
                 rrcd1.Fields("ComodoAutoNumberSede").Value = rrcd0.Fields("ComodoAutoNumberSede").Value
                 rrcd1.Fields("idsedelocale").Value = rrcd0.Fields("idsedelocale").Value
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 rrcd1.Close()
                 If ValoreProgress + Avanzamento > ImportaParziale.ProgressBar1.Maximum Then
                     ValoreProgress = 0

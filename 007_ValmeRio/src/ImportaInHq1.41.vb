@@ -160,16 +160,17 @@ Partial Module ImportaInHq1
                 ImportaParziale.ProgressBar1.Value = i
             End If
             ' When the query returns no rows, the loop body never runs.
-            Do While Not rrcd0.EOF
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
                 sSql = "select * from "
                 sSql = sSql & vbCrLf & " Personale"
                 sSql = sSql & vbCrLf & " where "
                 sSql = sSql & vbCrLf & " idContatto = " & rrcd0.Fields("idContatto").Value
                 sSql = sSql & vbCrLf & " and "
                 sSql = sSql & vbCrLf & " anno = " & rrcd0.Fields("Anno").Value
+                If Not IsDBNull(rrcd0.Fields("ComodoAutoNumberSede").Value) Then sSql = sSql & vbCrLf & " and ComodoAutoNumberSede = " & rrcd0.Fields("ComodoAutoNumberSede").Value
                 ' This lookup runs on cn, not cDest. Every row in rrcd0 has the same contact and
-                ' year, so each pass finds the same existing row and overwrites it, or adds a row
-                ' when none matches.
+                ' year, so the lookup also matches on ComodoAutoNumberSede; each pass overwrites
+                ' the row with that key, or adds a row when none matches.
                 rrcd1.Open(sSql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                 If rrcd1.EOF Then
                     rrcd1.AddNew()
@@ -222,6 +223,7 @@ Partial Module ImportaInHq1
                 rrcd1.Fields("Mese12").Value = rrcd0.Fields("Mese12").Value
                 rrcd1.Fields("Successivo").Value = rrcd0.Fields("Successivo").Value
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
                 ' This closes the recordset so the same object can be reopened on the next pass.
                 ' Opening an ADODB recordset that is already open raises an error.
                 rrcd1.Close()

@@ -35,7 +35,7 @@ Partial Friend Class Correzione_contabilità
         sql = sql & vbCrLf & "      FROM  PartitaDoppiaUsers"
         sql = sql & vbCrLf & "          where "
         sql = sql & vbCrLf & "          NumeroTransazione = E.NumeroTransazione "
-        sql = sql & vbCrLf & "          and IdSede = PartitaDoppiaUsers.idSede "
+        sql = sql & vbCrLf & "          and IdSede = E.IdSede "
         sql = sql & vbCrLf & "          and DataCorr = (SELECT    Max(DataCorr)"
         sql = sql & vbCrLf & "              FROM            PartitaDoppiaUsers PU"
         sql = sql & vbCrLf & "              where NumeroTransazione = PartitaDoppiaUsers.NumeroTransazione   "
@@ -235,7 +235,7 @@ Partial Friend Class Correzione_contabilità
             TblInput = TblInput & " tipoiva,"
             TblInput = TblInput & " seziva "
             TblInput = TblInput & " having (((IdSede) = " & C_Sede & ")"
-            TblInput = TblInput & " and  seziva is null or seziva = 0) "
+            TblInput = TblInput & " and  (seziva is null or seziva = 0)) "
             TblInput = TblInput & " ORDER BY NumeroTransazione, DataTransazione"
 
             Apri_Cs()
@@ -467,9 +467,12 @@ FoutN_O:
         On Error Resume Next
         If DataGrid1 Is Nothing Then Exit Sub
 
-        ' F12 restores the row height. RowTemplate only applies to rows created after this.
+        ' F12 restores the row height, on the rows shown and on those created later.
         If eventArgs.KeyCode = Keys.F12 Then
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
         Else
         End If
     End Sub

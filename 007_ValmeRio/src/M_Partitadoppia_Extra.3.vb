@@ -55,9 +55,10 @@ Moveztest_ext:
             rrcd4.Fields("idsedeamm").Value = C_SedeAmm
             rrcd4.Fields("idsedecompetenza").Value = C_SedeCompetenza
             rrcd4.Fields("idprogettorendiconto").Value = Id_Progetto
-            ' The rate starts at 1 and stays 1 when IsNt holds for the euro sum of the row.
+            ' The rate starts at 1 and stays 1 when IsNt holds for the euro sum or the foreign sum
+            ' of the row.
             rrcd4.Fields("TassoCambio").Value = 1
-            If IsNt(rrcd4.Fields("eurodepositi").Value + rrcd4.Fields("europrelievi").Value) Then
+            If IsNt(rrcd4.Fields("eurodepositi").Value + rrcd4.Fields("europrelievi").Value) Or IsNt(rrcd4.Fields("importodepositi").Value + rrcd4.Fields("importoprelievi").Value) Then
             Else
                 ' The rate is local amount over euro amount, rounded to 6 places: 1500 deposited
                 ' locally against 1000 euro gives 1.5.
@@ -118,7 +119,7 @@ Nonesistementytest_ext:
 		rrcd4.MoveFirst()
 		C_SedeCompetenza = rrcd4.Fields("idsedecompetenza").Value
 		C_SedeAmm = rrcd4.Fields("idsedeamm").Value
-		Check3.CheckState = rrcd4.Fields("definito").Value
+		Check3.CheckState = If(CBool(rrcd4.Fields("definito").Value), CheckState.Checked, CheckState.Unchecked)
 		C_Valuta = rrcd4.Fields("IdValuta").Value
 		Data.Text = rrcd4.Fields("dataTransazione").Value
 		Data_report.Text = rrcd4.Fields("DataReport").Value
@@ -160,7 +161,7 @@ Nonesistementy:
 			rrcd4.MoveFirst()
 			C_SedeCompetenza = rrcd4.Fields("idsedecompetenza").Value
 			C_SedeAmm = rrcd4.Fields("idsedeamm").Value
-			Check3.CheckState = rrcd4.Fields("definito").Value
+			Check3.CheckState = If(CBool(rrcd4.Fields("definito").Value), CheckState.Checked, CheckState.Unchecked)
 			C_Valuta = rrcd4.Fields("IdValuta").Value
 			Data.Text = rrcd4.Fields("dataTransazione").Value
 			Data_report.Text = rrcd4.Fields("DataReport").Value
@@ -215,6 +216,7 @@ Errore_Carica:
         somma_avere_euro = CDbl(Euroavere.Text) + 0
         Totale_e = (somma_dare_euro) - (somma_avere_euro)
         saldoeuro.Text = FormatNumber(Totale_e, 2)
+        rrcdtotali.Close()
 
 
     End Sub

@@ -237,9 +237,11 @@ Partial Friend Class M_RipartisciCorMR
 
 
         If eventArgs.KeyCode = Keys.F12 Then
-            ' The F12 height applies through the row template, so it affects rows created after
-            ' this.
+            ' The F12 height applies to the rows shown and to rows created after this.
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
         Else
         End If
     End Sub
@@ -310,6 +312,11 @@ Partial Friend Class M_RipartisciCorMR
     End Sub
 
     Private Sub DatareportOrigine_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DatareportOrigine.Enter
+        If Not IsDate(DataOrigine.Text) Then
+            MsgBox(S_WrongDate, MsgBoxStyle.Critical)
+            DataOrigine.Focus()
+            Exit Sub
+        End If
         ' The original report date follows the original date when it is empty or still shows
         ' today.
         If IsNt(DatareportOrigine.Text) OrElse CDate(DatareportOrigine.Text) = Today Then
