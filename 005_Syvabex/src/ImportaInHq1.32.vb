@@ -362,12 +362,7 @@ Resume Next
 Exit Sub
 errori:
         MsgBox(Err.Description)
-        If rrcd1.State = ADODB.ObjectStateEnum.adStateOpen Then
-            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
-            rrcd1.Close()
-        End If
-        If rrcd0.State = ADODB.ObjectStateEnum.adStateOpen Then rrcd0.Close()
-        If CnS.State = ADODB.ObjectStateEnum.adStateOpen Then CnS.Close()
+        ChiudiRecordsetImportHq1()
 
     End Sub
 

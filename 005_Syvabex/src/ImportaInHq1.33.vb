@@ -216,12 +216,7 @@ Partial Module ImportaInHq1
         Exit Sub
 ERR_NotaIntestazione:
         MsgBox(Err.Description)
-        If rrcd1.State = ADODB.ObjectStateEnum.adStateOpen Then
-            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
-            rrcd1.Close()
-        End If
-        If rrcd0.State = ADODB.ObjectStateEnum.adStateOpen Then rrcd0.Close()
-        If CnS.State = ADODB.ObjectStateEnum.adStateOpen Then CnS.Close()
+        ChiudiRecordsetImportHq1()
     End Sub
     ''' <summary>
     ''' Copies flat-fee debit notes from DbSource into DbOut. After the bulk insert, the row-by-row

@@ -139,12 +139,7 @@ errori:
         ' An error shows a message, closes what is open and stops the import, so the
         ' synchronization is not logged.
         MsgBox(Err.Description)
-        If rrcd1.State = ADODB.ObjectStateEnum.adStateOpen Then
-            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
-            rrcd1.Close()
-        End If
-        If rrcd0.State = ADODB.ObjectStateEnum.adStateOpen Then rrcd0.Close()
-        If CnS.State = ADODB.ObjectStateEnum.adStateOpen Then CnS.Close()
+        ChiudiRecordsetImportHq1()
         Exit Sub
     End Sub
 
@@ -357,12 +352,7 @@ errori:
 
         ' An error stops the import after closing what is open, so the log call does not run.
         MsgBox(Err.Description)
-        If rrcd1.State = ADODB.ObjectStateEnum.adStateOpen Then
-            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
-            rrcd1.Close()
-        End If
-        If rrcd0.State = ADODB.ObjectStateEnum.adStateOpen Then rrcd0.Close()
-        If CnS.State = ADODB.ObjectStateEnum.adStateOpen Then CnS.Close()
+        ChiudiRecordsetImportHq1()
         Exit Sub
     End Sub
 
