@@ -192,8 +192,8 @@ Partial Friend Class M_Ripartisci
 
 
         Dim rsOrig As New ADODB.Recordset
-        ' From here any failing statement is skipped and the next one runs, so a failed query
-        ' leaves Text1 at 0,00 and Text2 at the full original amount.
+        ' From here a failing statement shows its error and stops the calculation, so a failed
+        ' query leaves Text1 at 0,00 and Text2 empty.
         On Error GoTo ErrN
         Text1.Text = "0,00"
         ' The remainder starts from the original amount and drops by the net withdrawals of the
@@ -201,7 +201,8 @@ Partial Friend Class M_Ripartisci
         ' 1000 with net 350 shows 650,00.
         C_val = CDbl(AmountOrigine)
         rsOrig.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-        If Not rsOrig.EOF Then
+        ' With nothing split yet the sums are null, and the remainder stays the original amount.
+        If Not rsOrig.EOF AndAlso Not IsNt(rsOrig.Fields(If(C_Valuta = 1001, "Euro", "Valuta")).Value) Then
             If C_Valuta = 1001 Then
                 C_val = C_val - rsOrig.Fields("Euro").Value
                 Text1.Text = FormatNumber(rsOrig.Fields("Euro").Value, 2)
@@ -215,7 +216,8 @@ Partial Friend Class M_Ripartisci
         Text2.Text = FormatNumber(C_val, 2)
         Exit Sub
 ErrN:
-        Resume Next
+        MsgBox(Err.Description)
+        Text2.Text = ""
     End Sub
 
     Private Sub VisualizzaProporzione()
@@ -345,9 +347,9 @@ ErrN:
                 If UsaSedeAmm() Then
                     ComboSedeAmm.Focus()
                 Else
-                    ' When the administrative office is not used, focus stays on this combo after
-                    ' the office is confirmed.
-                    ComboSede.Focus()
+                    ' When the administrative office is not used, focus moves to the budget account
+                    ' after the office is confirmed.
+                    DcBItem.Focus()
                 End If
             End If
 
