@@ -189,7 +189,7 @@ Partial Friend Class M_Ripartisci
         ' above.
         If IsNt(N_transizioneRipartita) Then Me.Cursor = Cursors.Default : Exit Sub
 
-        ' From here on, errors are ignored. The drop on a table that does not exist yet, and the
+        ' Up to the summary query, errors are ignored. The drop on a table that does not exist yet, and the
         ' adds of columns the create already made, do not stop the run.
         On Error Resume Next
 
@@ -223,6 +223,8 @@ Partial Friend Class M_Ripartisci
         sql = sql & vbCrLf & " add Descrizione nvarchar(100) NULL"
 
         Call EseguiSqlCommTmp(sql)
+
+        On Error GoTo Errore_Riepilogo
 
         sql = "SELECT "
         sql = sql & vbCrLf & " partitadoppia.Description,"
@@ -286,8 +288,8 @@ Partial Friend Class M_Ripartisci
                 rrcd1.Fields("idtransazione").Value = .Fields("idtransazione").Value
                 rrcd1.Fields("idsede").Value = .Fields("idsede").Value
                 ' The column holds 100 characters, but Mid keeps at most the first 60 characters
-                ' of the description.
-                rrcd1.Fields("Descrizione").Value = Mid(.Fields("Description").Value, 1, 60)
+                ' of the description; a row without one gets an empty description.
+                rrcd1.Fields("Descrizione").Value = Mid(.Fields("Description").Value & "", 1, 60)
                 rrcd1.Fields("numerotransazione").Value = .Fields("numerotransazione").Value
                 rrcd1.Fields("Numerotransazioneorigine").Value = .Fields("Numerotransazioneorigine").Value
                 rrcd1.Fields("idsedeorigine").Value = .Fields("idsedeorigine").Value
@@ -309,6 +311,7 @@ Partial Friend Class M_Ripartisci
             Loop
             .Close()
         End With
+        rrcd1.Close()
 
         On Error Resume Next
 
@@ -319,6 +322,15 @@ Partial Friend Class M_Ripartisci
 
 
         Me.Cursor = Cursors.Default
+        Exit Sub
+
+Errore_Riepilogo:
+        Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
+        On Error Resume Next
+        rrcd1.CancelUpdate()
+        rrcd1.Close()
+        rrcd0.Close()
 
     End Sub
 

@@ -129,6 +129,7 @@ Partial Friend Class M_RipartisciCor
 		
 			rrds.Close()
                 rrds = Nothing
+		rrcd1.Close()
 			
 			
 			
