@@ -395,6 +395,7 @@ Partial Friend Class M_Ripartisci
 errsql: 
 		
 		MsgBox(Err.Description)
+		If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd1.Close()
 		
 	End Sub
 End Class
