@@ -150,8 +150,8 @@ Partial Class M_Ripartisci
 
                 If F_UsaBadge(rrcd4.Fields("idconto").Value) = True Then rrcd4.Fields("Badge").Value = .Fields("Badge").Value
 
-                ' From here to the end of the row, errors are ignored, including those raised by
-                ' Update. The jump to RIPARTISCI_ERR is set again at the top of the next row.
+                ' From here to the first Update, errors are ignored. That Update jumps to
+                ' RIPARTISCI_ERR on error, so no reversing row follows a rejected row.
                 On Error Resume Next
 
                 rrcd4.Fields("DValuta").Value = 0
@@ -169,6 +169,7 @@ Partial Class M_Ripartisci
                 rrcd4.Fields("AValuta").Value = rrcd4.Fields("importoprelievi").Value * 0
 
 
+                On Error GoTo RIPARTISCI_ERR
                 rrcd4.Update()
 
                 rrcd4.AddNew()
@@ -287,8 +288,11 @@ RIPARTISCI_Insert:
 		Call Close_rrcd()
 		
 		Exit Sub
-' Any error before On Error Resume Next ends at cleanup, leaving the rows written so far in place.
+' Any error handled here is shown and ends at cleanup, leaving the rows written so far in place.
 RIPARTISCI_ERR: 
+		MsgBox(Err.Description)
+		' A row left half-written by a failed Update is dropped, so Close_rrcd can close rrcd4.
+		If rrcd4.State = ObjectStateEnum.adStateOpen AndAlso rrcd4.EditMode <> EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
 		Resume RIPARTISCI_Insert
 		Command1_Click(Command1, New System.EventArgs())
 		
