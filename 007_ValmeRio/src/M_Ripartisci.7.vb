@@ -15,6 +15,8 @@ LegNr:
         ' numerotransazione.
         If IsNt(iii) Then GoTo LegNr
         rrcd4.Open("select * from partitadoppia where idtransazione =0", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+        cn.BeginTrans()
+        Dim okPair As Boolean = True
         ' legErr resumes at the next line, so a failing assignment is skipped rather than aborting
         ' the pair.
         On Error GoTo legErr
@@ -67,7 +69,9 @@ LegNr:
         End If
         rrcd4!DValuta = rrcd4!importodepositi * 0
         rrcd4!AValuta = rrcd4!importoprelievi * 0
+        Err.Clear()
         rrcd4.Update()
+        If Err.Number <> 0 Then okPair = False
         rrcd4.AddNew()
         rrcd4!idsedeamm = C_sedeAmmOrigine
         rrcd4!dataTransazione = rrcd0!dataTransazione
@@ -126,7 +130,16 @@ LegNr:
         End If
         rrcd4!DValuta = rrcd4!importodepositi * 0
         rrcd4!AValuta = rrcd4!importoprelievi * 0
+        Err.Clear()
         rrcd4.Update()
+        If Err.Number <> 0 Then okPair = False
+        If okPair Then
+            cn.CommitTrans()
+        Else
+            rrcd4.CancelUpdate()
+            cn.RollbackTrans()
+            MsgBox(S_InfoNonSalvo)
+        End If
 legSave:
         rrcd4.Close()
         ' Numbering runs even when no rows were written.
