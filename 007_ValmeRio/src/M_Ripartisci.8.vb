@@ -149,8 +149,7 @@ PrimaOK:
                 rrcd4.Fields("Ref_Nr").Value = Nrmov.Text
                 If F_UsaBadge(rrcd4.Fields("idconto").Value) = True Then rrcd4.Fields("Badge").Value = rrcd0.Fields("Badge").Value
 
-                ' From here until On Error GoTo L3 runs again for the next project row, errors are
-                ' skipped silently.
+                ' From here until just before each Update, errors are skipped silently.
                 On Error Resume Next
                 rrcd4.Fields("DValuta").Value = 0
                 rrcd4.Fields("AValuta").Value = 0
@@ -163,7 +162,9 @@ PrimaOK:
                 ' DValuta and AValuta always end as zero.
                 rrcd4.Fields("DValuta").Value = rrcd4.Fields("importodepositi").Value * 0
                 rrcd4.Fields("AValuta").Value = rrcd4.Fields("importoprelievi").Value * 0
+                On Error GoTo L3
                 rrcd4.Update()
+                On Error Resume Next
 
 
 
@@ -242,6 +243,7 @@ PrimaOK:
                 End If
                 rrcd4.Fields("DValuta").Value = rrcd4.Fields("importodepositi").Value * 0
                 rrcd4.Fields("AValuta").Value = rrcd4.Fields("importoprelievi").Value * 0
+                On Error GoTo L3
                 rrcd4.Update()
                 rcd.MoveNext()
 
