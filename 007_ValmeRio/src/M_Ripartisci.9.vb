@@ -10,7 +10,7 @@ Partial Friend Class M_Ripartisci
 			Data_report.Focus()
 			Exit Sub
 		End If
-		If Not IsNt(Perc.Text) Then
+		If Not IsNt(Perc.Text) And IsNumeric(Perc.Text) Then
 			' The amount is derived from the percentage and rounded to 2 decimals. For example, a
 			' total of 1200 at 12.5 percent gives 150.00. Adding 0 makes the percentage text take
 			' part as a number.
@@ -229,14 +229,14 @@ Partial Friend Class M_Ripartisci
                 ' Every copied row starts with a proportion of 0.
                 .Fields("Proporzione").Value = 0
                 On Error Resume Next
-                rrcd4.Fields("DValuta").Value = 0
-                rrcd4.Fields("AValuta").Value = 0
-                If rrcd4.Fields("IdValuta").Value = 1001 Then
-                    rrcd4.Fields("importodepositi").Value = rrcd4.Fields("eurodepositi").Value
-                    rrcd4.Fields("importoprelievi").Value = rrcd4.Fields("europrelievi").Value
+                .Fields("DValuta").Value = 0
+                .Fields("AValuta").Value = 0
+                If .Fields("IdValuta").Value = 1001 Then
+                    .Fields("importodepositi").Value = .Fields("eurodepositi").Value
+                    .Fields("importoprelievi").Value = .Fields("europrelievi").Value
                 End If
-                rrcd4.Fields("DValuta").Value = rrcd4.Fields("importodepositi").Value * 0
-                rrcd4.Fields("AValuta").Value = rrcd4.Fields("importoprelievi").Value * 0
+                .Fields("DValuta").Value = .Fields("importodepositi").Value * 0
+                .Fields("AValuta").Value = .Fields("importoprelievi").Value * 0
                 .Update()
                 rrcd0.MoveNext()
             End While
