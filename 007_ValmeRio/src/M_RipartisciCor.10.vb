@@ -245,6 +245,10 @@ Partial Friend Class M_RipartisciCor
         Exit Sub
 L0:
         MsgBox(Err.Description)
+        If Not RsOrigine Is Nothing Then
+            If RsOrigine.State = ADODB.ObjectStateEnum.adStateOpen Then RsOrigine.Close()
+            RsOrigine = Nothing
+        End If
 
     End Sub
 	Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
@@ -260,7 +264,9 @@ L0:
         ' This workstation's current ledger table becomes the Old copy. It must outlive the INSERT
         ' below, which reads its rows back.
         sql = "EXECUTE sp_rename N'TempLgg" & NomePc & "', N'TempLgg" & NomePc & "Old', 'OBJECT'"
+        Err.Clear()
         cn.Execute(sql)
+        Dim RinominaFallita As Boolean = (Err.Number <> 0)
 
        
         LoadForm("m_Ripartisci", True)
@@ -270,10 +276,10 @@ L0:
         Stringa = "TempLgg" & NomePc
 
 
-        ' If the rename failed, the table still exists under this name, and dropping it lets the
-        ' CREATE below succeed.
+        ' The drop runs only after a successful rename, so a table that could not be renamed
+        ' keeps its rows.
         sql = " drop TABLE " & Stringa
-        EseguiSqlComm((sql))
+        If Not RinominaFallita Then EseguiSqlComm((sql))
 
         sql = " CREATE TABLE " & Stringa + "("
 
