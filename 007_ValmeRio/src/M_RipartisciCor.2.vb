@@ -45,10 +45,11 @@ Partial Friend Class M_RipartisciCor
 		Dim Risultato As Decimal
 		Dim rs As ADODB.Recordset
 		
-		If IsNt(Dare.Text) And IsNt(avere.Text) Then Exit Sub 
+		If IsNt(Dare.Text) Then Exit Sub 
 		If IsNt(TotaleOriginale.Text) Then Exit Sub 
 		
 		importototale = CDbl(Dare.Text) + 0
+		If importototale = 0 Then Exit Sub
 		
 		rs = rrcd0
 		sql = "SELECT SUM("
@@ -92,6 +93,7 @@ Partial Friend Class M_RipartisciCor
 		sql = sql & ") AS Ripartito FROM TempLgg" & ApriDbSede.NomePc
 		
 		rs.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+		Risultato = 0
 		If rs.EOF = False Then
 			If IsDBNull(rs.Fields(0).Value) = False Then
 				Risultato = rs.Fields(0).Value
@@ -197,7 +199,7 @@ Partial Friend Class M_RipartisciCor
 				If UsaSedeAmm = True Then
 					ComboSedeAmm.Focus()
 				Else
-					ComboSede.Focus()
+					DcBItem.Focus()
 				End If
 			End If
 		End If
