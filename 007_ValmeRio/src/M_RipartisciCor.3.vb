@@ -7,8 +7,8 @@ Partial Friend Class M_RipartisciCor
 	Public WithEvents DataGrid1 As System.Windows.Forms.DataGridView
 
 	Private Sub Command13_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command13.Click
-		Cursor = System.Windows.Forms.Cursors.AppStarting
 		If IsNothing.IsNt(N_transizione) Then Exit Sub
+		Cursor = System.Windows.Forms.Cursors.AppStarting
 		On Error Resume Next
 		ApriDbSede.Apri_SCTemp()
 		
