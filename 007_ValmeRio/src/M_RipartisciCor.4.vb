@@ -251,8 +251,9 @@ Partial Friend Class M_RipartisciCor
 
 
             DataOrigine.Focus()
-
+            Exit Sub
 L0:
+            MsgBox(Err.Description, MsgBoxStyle.Critical)
         Else
 
         End If
