@@ -159,7 +159,9 @@ Partial Friend Class M_RipartisciCor
         ' reads and the rebalancing SQL are ignored.
         On Error Resume Next
         rrcd1.Fields("Badge").Value = N_Badge
+        Err.Clear()
         rrcd1.Update()
+        If Err.Number <> 0 Then Errore = True : rrcd1.CancelUpdate() : rrcd1.Close() : Exit Sub
         rrcd1.Close()
         Dim A_transazione, A_Transazione_Storno, A_Sede_Transazione, A_SedeStorno As Double
 
@@ -230,7 +232,7 @@ Partial Friend Class M_RipartisciCor
         If IsNt(DescrizioneOrigine.Text) Then
             Errore = True
             DescrizioneOrigine.Focus()
-
+            Exit Sub
         End If
         If IsNt(C_IdGruppoOrigine) Then
             Errore = True
@@ -282,7 +284,9 @@ Partial Friend Class M_RipartisciCor
         End If
         rrcd1.Fields("Description").Value = DescrizioneOrigine.Text
         On Error Resume Next
+        Err.Clear()
         rrcd1.Update()
+        If Err.Number <> 0 Then Errore = True : rrcd1.CancelUpdate() : rrcd1.Close() : Exit Sub
 
         rrcd1.Close()
 
