@@ -19,6 +19,7 @@ Partial Class M_RipartisciCor
         If IsNt(N_rigaStorno) = True Then Exit Sub
         ' The table name ends with NomePc, so the query reads the TempLgg table of that name.
         Ts.Open("Select * from TempLgg" & NomePc & " where idtransazione=" & N_rigaStorno, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+        Try
         ' Fields are filled only when the row's numerotransazione equals its
         ' NumeroTransazioneStorno; otherwise only the values cleared above change.
         If Not Ts.Fields("numerotransazione").Value = Ts.Fields("NumeroTransazioneStorno").Value Then
@@ -53,14 +54,16 @@ Partial Class M_RipartisciCor
                 C_IdGruppoOrigine = Ts.Fields("IdGruppo").Value
             End If
             DcProgetto.Focus()
-            ImportoStorno = Ts.Fields("importoprelievi").Value
+            If IsNt(Ts.Fields("importoprelievi").Value) = True Then ImportoStorno = 0 Else ImportoStorno = Ts.Fields("importoprelievi").Value
             ' Withdrawals become the credit side and deposits the debit side; FormatNumber rounds
             ' to two places, so 1234.567 is stored as 1234.57.
             AvereOrigine = FormatNumber(ImportoStorno, 2)
-            ImportoStorno = Ts.Fields("importodepositi").Value
+            If IsNt(Ts.Fields("importodepositi").Value) = True Then ImportoStorno = 0 Else ImportoStorno = Ts.Fields("importodepositi").Value
             DareOrigine = FormatNumber(ImportoStorno, 2)
         End If
-        Ts.Close()
+        Finally
+            Ts.Close()
+        End Try
 
     End Sub
 End Class
