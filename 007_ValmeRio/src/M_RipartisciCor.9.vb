@@ -44,9 +44,10 @@ Partial Friend Class M_RipartisciCor
 		
 		sql = "Select * from TempLgg" & NomePc
 		sql = sql & vbNewLine & " where "
-		' The first pass covers only rows whose number and site equal their storno number and
-		' site.
+		' The first pass covers only rows, other than number 0, whose number and site equal their
+		' storno number and site.
 		sql = sql & vbNewLine & " (numerotransazione = numerotransazionestorno And " & " idsede = idsedestorno) "
+		sql = sql & vbNewLine & " And numerotransazione <> 0 "
 		
 		OpenRSet(rs, sql, cn, True)
 		
