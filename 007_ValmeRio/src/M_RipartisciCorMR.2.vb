@@ -175,7 +175,7 @@ Partial Friend Class M_RipartisciCorMR
         ' If the dates fall in the closed period, both are moved to the day after DataDef and
         ' loading stops before the balance and account are shown. DateSerial rolls over the month,
         ' so 31 January gives 1 February.
-        If ControllaDate(CDate(DataOrigine.Text), CDate(DatareportOrigine.Text), C_progettorendicontoOrigine, Controlla_correzione_Buste.Sede_PassaggioRipartita) = False Then
+        If IsDate(DataOrigine.Text) AndAlso IsDate(DatareportOrigine.Text) AndAlso ControllaDate(CDate(DataOrigine.Text), CDate(DatareportOrigine.Text), C_progettorendicontoOrigine, Controlla_correzione_Buste.Sede_PassaggioRipartita) = False Then
             MsgBox(S_WrongDate, MsgBoxStyle.Critical)
             DataInizioElaborazione()
             DataOrigine.Text = DateSerial(Year(DataDef), Month(DataDef), Day(DataDef) + 1)
@@ -309,9 +309,8 @@ L0:
                 If UsaSedeAmm() = True Then
                     ComboSedeAmm.Focus()
                 Else
-                    ' Without administrative offices, focus stays here until a different control
-                    ' is chosen.
-                    ComboSede.Focus()
+                    ' Without administrative offices, the user goes straight to the account.
+                    DcBItem.Focus()
                 End If
             End If
         End If
