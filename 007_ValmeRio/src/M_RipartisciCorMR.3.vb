@@ -528,11 +528,11 @@ CaricaComboCL:
                         ' enough for the cent rounding below.
                         Perc.Text = FormatNumber(ImportoConVirgola, 10)
 
+                        ' Percentages are applied to the original total and rounded to cents. For
+                        ' example, a total of 1250.00 at 12.5 percent gives 156.25, and 1000.00 at
+                        ' 33.3333333333 gives 333.33.
+                        Importo.Text = Math.Round(CDec(TotaleOriginale.Text) * CDec(Perc.Text) / 100, 2)
                     End If
-                    ' Percentages are applied to the original total and rounded to cents. For
-                    ' example, a total of 1250.00 at 12.5 percent gives 156.25, and 1000.00 at
-                    ' 33.3333333333 gives 333.33.
-                    Importo.Text = Math.Round(CDec(TotaleOriginale.Text) * CDec(Perc.Text) / 100, 2)
                 End If
 
                 Importo.Focus()
