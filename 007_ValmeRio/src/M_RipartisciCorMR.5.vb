@@ -171,6 +171,7 @@ Partial Friend Class M_RipartisciCorMR
         rrcd1("IdGruppo").Value = 0
         On Error Resume Next
         rrcd1("Badge").Value = N_Badge
+        On Error GoTo ErroreSalvataggio
         rrcd1.Update()
         rrcd1.Close()
 
@@ -248,6 +249,17 @@ Partial Friend Class M_RipartisciCorMR
         sql = "UPDATE TempLggMR" & NomePc
         sql = sql & vbCrLf & " SET  QuotaPR = QuotaPR*-1 WHERE QuotaPR < 0 "
         cn.Execute(sql)
+        Exit Sub
+
+ErroreSalvataggio:
+        Errore = True
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
+        On Error GoTo -1
+        On Error Resume Next
+        If rrcd1.State <> ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
 
     End Sub
     Private Sub SalvataggioStorno()
