@@ -66,7 +66,7 @@ Partial Friend Class M_RipartisciCorMR
             If IsNothing.IsNt(RR.Fields("idsedecompetenza").Value) = False Then
                 C_SedeC = RR.Fields("idsedecompetenza").Value
 
-                If IsNothing.IsNt(C_SedeAmm) = False Then
+                If IsNothing.IsNt(C_SedeC) = False Then
                     ComboSede.Text = CaricaValore("elencosedi", "città", "idsede", C_SedeC)
                 End If
             End If
@@ -165,7 +165,7 @@ Errori:
         If IsNothing.IsNt(Dare.Text) And IsNothing.IsNt(avere.Text) Then Exit Sub
 
         If IsNothing.IsNt(TotaleOriginale.Text) = True Then Exit Sub
-        iii = CDbl(Dare.Text) + CDbl(0)
+        If Not IsNothing.IsNt(Dare.Text) Then iii = CDbl(Dare.Text) + CDbl(0)
 
         sql = "Select"
         sql = sql & vbCrLf & " Sum(QuotaPR)  As Ripartito FROM TempLggMR" & NomePc
@@ -191,6 +191,7 @@ Errori:
         sql = "Select"
         sql = sql & vbCrLf & " Sum(QuotaPR)  As Ripartito FROM TempLggMR" & NomePc
         sql = sql & vbCrLf & " WHERE  NumeroTransazione = numerotransazionestorno"
+        jjj = 0
 
         With rrcd0
             .Open(sql, cn,
@@ -310,9 +311,14 @@ Errori:
         Exit Sub
 Errore:
         MsgBox(Err.Description)
-        ' Execution continues with the statement after the failing one, so later steps still run
-        ' after an earlier step fails.
-        Resume Next
+        ' Execution stops at the failing step, so later steps do not run after an earlier step
+        ' fails.
+        If rrcd1.State = ADODB.ObjectStateEnum.adStateOpen Then
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        If rrcd3.State = ADODB.ObjectStateEnum.adStateOpen Then rrcd3.Close()
+        Exit Sub
     End Sub
 
 
