@@ -134,7 +134,7 @@ Partial Friend Class M_RipartisciCor
             sql = sql & vbCrLf & " Idconto, "
             sql = sql & vbCrLf & " NomeConto + ' ' + ContoReport as NomeConto "
             sql = sql & vbCrLf & " From conti "
-            sql = sql & vbCrLf & " where ("
+            sql = sql & vbCrLf & " where (("
             sql = sql & vbCrLf & " (idprogetto = 10000001) "
             sql = sql & vbCrLf & " and not (contoreport like '%.0')"
             sql = sql & vbCrLf & " )"
@@ -146,6 +146,7 @@ Partial Friend Class M_RipartisciCor
                 sql = sql & vbCrLf & " and not (contoreport like '%.0')"
                 sql = sql & vbCrLf & " )"
             End If
+            sql = sql & vbCrLf & " )"
             'BUDGET competenza
             '08/06/2007  Modifica
         ElseIf Option10.Checked = True Then
@@ -187,7 +188,7 @@ Partial Friend Class M_RipartisciCor
             sql = sql & vbCrLf & " Idconto, "
             sql = sql & vbCrLf & " NomeConto + ' ' + ContoReport as NomeConto "
             sql = sql & vbCrLf & " From conti "
-            sql = sql & vbCrLf & " where ("
+            sql = sql & vbCrLf & " where (("
             sql = sql & vbCrLf & " (idprogetto = 10000001) "
             sql = sql & vbCrLf & " and not exists (select idconto from tipoanagrafica T"
             sql = sql & vbCrLf & " where t.idconto = conti.idconto)"
@@ -202,6 +203,7 @@ Partial Friend Class M_RipartisciCor
                 sql = sql & vbCrLf & " and not (contoreport like '%.0')"
                 sql = sql & vbCrLf & " )"
             End If
+            sql = sql & vbCrLf & " )"
         End If
         sql = sql & vbCrLf & " and (idmastro = 1 or idmastro = 4) "
         'AGGIUSTATO AGGIUNGI PROGETTO DI RENDICONTO SE ESISTE

@@ -196,6 +196,7 @@ Partial Friend Class M_RipartisciCorMR
         Exit Sub
 Errore:
         MsgBox(Err.Description)
+        If Not Rs Is Nothing AndAlso Rs.State = ObjectStateEnum.adStateOpen Then Rs.Close()
     End Sub
 
     ''' <summary>
@@ -212,7 +213,7 @@ Errore:
             sql = sql & vbCrLf & " Idconto, "
             sql = sql & vbCrLf & " NomeConto + ' ' + ContoReport as NomeConto "
             sql = sql & vbCrLf & " From conti "
-            sql = sql & vbCrLf & " where ("
+            sql = sql & vbCrLf & " where (("
             sql = sql & vbCrLf & " (idprogetto = 10000001) "
             ' Accounts whose ContoReport ends in ".0" are never listed, in any branch.
             sql = sql & vbCrLf & " and not (contoreport like '%.0')"
@@ -224,6 +225,7 @@ Errore:
                 sql = sql & vbCrLf & " and not (contoreport like '%.0')"
                 sql = sql & vbCrLf & " )"
             End If
+            sql = sql & vbCrLf & " )"
         ElseIf Option10.Checked = True Then
             ' Option10 and Option11 list the accounts of one project only: C_ProgettoRendiconto,
             ' or 10000001 when IsNt returns True for it.
@@ -263,7 +265,7 @@ Errore:
             sql = sql & vbCrLf & " Idconto, "
             sql = sql & vbCrLf & " NomeConto + ' ' + ContoReport as NomeConto "
             sql = sql & vbCrLf & " From conti "
-            sql = sql & vbCrLf & " where ("
+            sql = sql & vbCrLf & " where (("
             sql = sql & vbCrLf & " (idprogetto = 10000001) "
             sql = sql & vbCrLf & " and not exists (select idconto from tipoanagrafica T"
             sql = sql & vbCrLf & " where t.idconto = conti.idconto)"
@@ -278,6 +280,7 @@ Errore:
                 sql = sql & vbCrLf & " and not (contoreport like '%.0')"
                 sql = sql & vbCrLf & " )"
             End If
+            sql = sql & vbCrLf & " )"
         End If
         ' Appended after every branch, matching the master-account filter (1 or 4) used in
         ' VisualizzaOrigine.
