@@ -397,10 +397,9 @@ Partial Friend Class M_RipartisciCorMR
             Dim eurodare As Decimal = rrcd0!EuroDepositi
             eurodare = eurodare - rrcd0!EuroPrelievi
 
-            ' These are totals over all TempLggMR rows of the same transaction and site, and the
-            ' current row is always among them. The difference below is this row's net minus that
-            ' total, so it is zero when the row is alone in its group. Example: a row net of 40.00
-            ' and a group net of 100.00 give -60.00.
+            ' These are totals over the scaled TempLgg lines of the same transaction and site. The
+            ' difference below is this row's net minus that total, that is the rounding gap.
+            ' Example: a row net of 100.00 and lines totalling 99.99 give 0.01.
             sql = "Select "
             sql = sql & vbCrLf & "Min(IdAutonumber) As Id"
             sql = sql & vbCrLf & "   ,Sum(ImportoDepositi) as ImportoDepositi"
@@ -408,7 +407,7 @@ Partial Friend Class M_RipartisciCorMR
             sql = sql & vbCrLf & "   ,Sum(EuroDepositi) AS EuroDepositi"
             sql = sql & vbCrLf & "   ,SUM(EuroPrelievi) as EuroPrelievi"
 
-            sql = sql & vbCrLf & "FROM TempLggMR" & NomePc & " "
+            sql = sql & vbCrLf & "FROM TempLgg" & NomePc & " "
             sql = sql & vbCrLf & "where  NumeroTransazione = " & rrcd0!NumeroTransazione
             sql = sql & vbCrLf & "and  idSede =  " & rrcd0!IdSede
             rrcd3.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
@@ -429,6 +428,9 @@ Partial Friend Class M_RipartisciCorMR
 
             impdare = impdare - impdarem
             eurodare = eurodare - eurodarem
+            ' Outside currency 1001 a row's euro columns repeat its own-currency amount, as
+            ' Salvataggio writes it, so they give no euro gap.
+            If C_Valuta <> 1001 Then eurodare = 0
             rrcd3.Close()
 
             If impdare <> 0 Or eurodare <> 0 Then
@@ -647,10 +649,10 @@ L0:
         cn.Execute(sql)
 
 
-        ' Negative Depositi are moved to Prelievi as positive values. Prelievi is replaced, not
-        ' added to. Example: Depositi -33.33 becomes Prelievi 33.33 and Depositi 0.
+        ' Negative Depositi are moved to Prelievi as positive values, added to any existing
+        ' Prelievi. Example: Depositi -33.33 becomes Prelievi 33.33 and Depositi 0.
         sql = "UPDATE TempLgg" & NomePc
-        sql = sql & vbCrLf & "   SET ImportoPrelievi =ImportoDepositi *-1, ImportoDepositi =0"
+        sql = sql & vbCrLf & "   SET ImportoPrelievi =ISNULL(ImportoPrelievi,0) - ImportoDepositi, ImportoDepositi =0"
         sql = sql & vbCrLf & "   WHERE ImportoDepositi < 0"
 
         cn.Execute(sql)
@@ -658,7 +660,7 @@ L0:
 
         ' The euro columns are flipped on their own test, independently of the local ones.
         sql = "UPDATE TempLgg" & NomePc
-        sql = sql & vbCrLf & "   SET EuroPrelievi =EuroDepositi *-1, EuroDepositi =0"
+        sql = sql & vbCrLf & "   SET EuroPrelievi =ISNULL(EuroPrelievi,0) - EuroDepositi, EuroDepositi =0"
         sql = sql & vbCrLf & "   WHERE EuroDepositi < 0"
         cn.Execute(sql)
         Exit Sub
