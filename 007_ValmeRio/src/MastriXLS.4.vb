@@ -119,7 +119,11 @@ Partial Module MastriXLS
 
 		Ssql &= vbCrLf & " 'Riporto dal periodo precedente',"
 		Ssql &= vbCrLf & "'', "
-		Ssql &= vbCrLf & " Valute.Descrizione, "
+		If RaggruppaValuta = True Then
+			Ssql &= vbCrLf & " Valute.Descrizione, "
+		Else
+			Ssql &= vbCrLf & " '', "
+		End If
 		Ssql &= vbCrLf & " Sum(P.ImportoDepositi) ,"
 		Ssql &= vbCrLf & " Sum(P.ImportoPrelievi) ,"
 		Ssql &= vbCrLf & " Sum(P.EuroDepositi) ,"
