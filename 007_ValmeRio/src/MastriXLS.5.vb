@@ -186,7 +186,7 @@ Partial Module MastriXLS
         If Not IsNothing.IsNt(VariabiliComuni.RaggruppaSede) Then
             Ssql = Ssql & vbCrLf & ", elencosedi.Città"
         End If
-        If Not IsNothing.IsNt(VariabiliComuni.RaggruppaProgetto) Then
+        If Not (IsNothing.IsNt(VariabiliComuni.RaggruppaProgetto)) Or Not (IsNothing.IsNt(VariabiliComuni.Id_Progetto)) Then
             Ssql = Ssql & vbCrLf & ", P.Idprogettorendiconto "
         End If
 
@@ -260,10 +260,11 @@ Partial Module MastriXLS
         On Error Resume Next
         Stringa = "Drop view SaldiMastri "
         EseguiSqlComm(Stringa)
+        On Error GoTo End_Sub
         ' The view name is fixed, so each call replaces SaldiMastri for every session using this
         ' database.
         Stringa = "create view SaldiMastri as (      " & Ssql & ")"
-        EseguiSqlComm(Stringa)
+        cn.Execute(Stringa)
         On Error GoTo 0
 
         rrcd1.Open("Select * from SaldiMastri", cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
