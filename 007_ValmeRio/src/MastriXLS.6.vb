@@ -52,7 +52,7 @@ Partial Module MastriXLS
         aSql1 &= vbCrLf & " INNER JOIN " & NomeContabilità & " AS P  ON  gruppicoge.IDGruppo = P.idgruppo "
         aSql1 &= vbCrLf & " left JOIN progetti  ON P.idprogettorendiconto = progetti.ID "
         aSql1 &= vbCrLf & " left JOIN elencosedi ON P.IdSede = elencosedi.IdSede"
-        aSql1 &= vbCrLf & " INNER JOIN contatti ON contatti.IDcontatto = P.idcontatto "
+        aSql1 &= vbCrLf & " left JOIN contatti ON contatti.IDcontatto = P.idcontatto "
         aSql1 &= vbCrLf & " INNER JOIN valute ON P.IDValuta = valute.id "
         aSql1 &= vbCrLf & " INNER JOIN Conti ON P.IDConto =Conti.idConto "
         aSql1 &= vbCrLf & " WHERE"
@@ -337,7 +337,7 @@ Partial Module MastriXLS
         ' A left join, so rows without a funder stay in the result.
         aSql1 &= vbCrLf & " left JOIN  finanziatore  F ON progetti.idFinanziatore = F.idFinanziatore "
         aSql1 &= vbCrLf & " left JOIN elencosedi ON P.IdSede = elencosedi.IdSede"
-        aSql1 &= vbCrLf & " INNER JOIN contatti ON contatti.IDcontatto = P.idcontatto "
+        aSql1 &= vbCrLf & " left JOIN contatti ON contatti.IDcontatto = P.idcontatto "
         aSql1 &= vbCrLf & " INNER JOIN valute ON P.IDValuta = valute.id "
         aSql1 &= vbCrLf & " INNER JOIN Conti ON P.IDConto =Conti.idConto "
         aSql1 &= vbCrLf & " WHERE"
