@@ -292,7 +292,7 @@ Partial Module MastriXLS
         Ssql = Ssql & vbCrLf & ", idContatto"
 
         Ssql = Ssql & vbCrLf & " )"
-        SalvaInTxtComando(sql)
+        SalvaInTxtComando(Ssql)
 
         cn.Execute(Ssql)
 
@@ -327,7 +327,7 @@ Partial Module MastriXLS
         Ssql = Ssql & vbCrLf & " , Decrementi"
 
         ' Closing balance, for example 100 + 50 - 30 = 120.
-        Ssql = Ssql & vbCrLf & " , AmountEuro+Incrementi-Decrementi as saldo"
+        Ssql = Ssql & vbCrLf & " , COALESCE(AmountEuro,0)+COALESCE(Incrementi,0)-COALESCE(Decrementi,0) as saldo"
 
         Ssql = Ssql & vbCrLf & " FROM EstraiElencoMov" & ApriDbSede.NomePc
 
@@ -340,7 +340,7 @@ Partial Module MastriXLS
         Ssql = Ssql & vbCrLf & " Left OUTER JOIN  EstraiAperture" & ApriDbSede.NomePc & "  ON EstraiElencoMov" & ApriDbSede.NomePc & ".idgruppo = EstraiAperture" & ApriDbSede.NomePc & ".IDGruppo"
         Ssql = Ssql & vbCrLf & " AND   EstraiElencoMov" & ApriDbSede.NomePc & ".idContatto = EstraiAperture" & ApriDbSede.NomePc & ".idContatto"
 
-        Ssql = Ssql & vbCrLf & " LEFT OUTER JOIN  EstraiVariazioni" & ApriDbSede.NomePc & "  ON EstraiVariazioni" & ApriDbSede.NomePc & ".idgruppo = EstraiAperture" & ApriDbSede.NomePc & ".IDGruppo"
+        Ssql = Ssql & vbCrLf & " LEFT OUTER JOIN  EstraiVariazioni" & ApriDbSede.NomePc & "  ON EstraiVariazioni" & ApriDbSede.NomePc & ".idgruppo = EstraiElencoMov" & ApriDbSede.NomePc & ".idgruppo"
         Ssql = Ssql & vbCrLf & " AND   EstraiElencoMov" & ApriDbSede.NomePc & ".idContatto = EstraiVariazioni" & ApriDbSede.NomePc & ".idContatto "
 
         Ssql = Ssql & vbCrLf & " )"
@@ -376,6 +376,8 @@ Errori:
         cn.Execute(Ssql)
 
         '------------------------------------------------------------------------------------------------------------------------------
+
+        On Error GoTo Errori
 
         Ssql = "Create View EstraiElencoMov" & ApriDbSede.NomePc & " as ("
 
@@ -521,8 +523,8 @@ Errori:
         ' A positive opening was summed into Incrementi, so it is removed: Apertura 100 and
         ' Incrementi 250 give 150. A negative opening was summed into Decrementi: Apertura -40 and
         ' Decrementi 90 give 50.
-        Ssql = Ssql & vbCrLf & " , CASE WHEN Apertura Is NULL Or Apertura > 0 THEN Incrementi ELSE Incrementi - Apertura END AS Incrementi"
-        Ssql = Ssql & vbCrLf & " , CASE WHEN Apertura Is NULL Or  Apertura < 0 THEN Decrementi ELSE Decrementi - (Apertura * - 1) END AS Decrementi"
+        Ssql = Ssql & vbCrLf & " , CASE WHEN Apertura Is NULL Or Apertura < 0 THEN Incrementi ELSE Incrementi - Apertura END AS Incrementi"
+        Ssql = Ssql & vbCrLf & " , CASE WHEN Apertura Is NULL Or  Apertura > 0 THEN Decrementi ELSE Decrementi - (Apertura * - 1) END AS Decrementi"
 
         ' Saldo already includes the opening. For example, with Apertura 100, raw Incrementi 250
         ' and Decrementi 30, Saldo is 220, which equals 100 + 150 - 30.
