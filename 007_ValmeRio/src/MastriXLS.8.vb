@@ -265,8 +265,8 @@ Partial Module MastriXLS
         Ssql = Ssql + vbCrLf + " , Incrementi"
         Ssql = Ssql + vbCrLf + " , Decrementi"
         ' For example, an opening of 100 with 50 of increases and 30 of decreases gives 120. A
-        ' pair with no row in either joined view gets NULL here, not 0.
-        Ssql = Ssql + vbCrLf + " , AmountEuro+Incrementi-Decrementi as saldo"
+        ' pair with no row in either joined view counts that missing part as 0.
+        Ssql = Ssql + vbCrLf + " , Case when AmountEuro IS NULL THEN 0 ELSE AmountEuro END + Case when Incrementi IS NULL THEN 0 ELSE Incrementi END - Case when Decrementi IS NULL THEN 0 ELSE Decrementi END as saldo"
         Ssql = Ssql + vbCrLf + "FROM EstraiElencoMov" & NomePc
         ' The inner join drops pairs whose group has no row in gruppicoge.
         Ssql = Ssql + vbCrLf + "INNER JOIN               gruppicoge ON EstraiElencoMov" & NomePc & ".idgruppo = gruppicoge.IDGruppo "
