@@ -250,14 +250,15 @@ Partial Public Class Avvio_Synchro
         ' processed.
         AggiornaTutteLeTabelleLista()
         On Error Resume Next
-        ' Deletes every row whose budgetitem and NomeTabella pair occurs more than once. All
-        ' copies go, not all but one. Rows with a null budgetitem are never counted or matched, so
+        ' Where a budgetitem and NomeTabella pair occurs more than once, deletes every copy but the
+        ' first (lowest IdAutoNumber). Rows with a null budgetitem are never counted or matched, so
         ' they stay.
         sql = " DELETE"
         sql = sql & vbCrLf & " FROM   dizionario"
         sql = sql & vbCrLf & " WHERE        ((SELECT        COUNT(budgetitem) AS Expr1"
         sql = sql & vbCrLf & "           FROM   dizionario AS D"
-        sql = sql & vbCrLf & "WHERE      (budgetitem = Dizionario.budgetitem) AND (NomeTabella = Dizionario.Nometabella)) > 1)"
+        sql = sql & vbCrLf & "WHERE      (budgetitem = Dizionario.budgetitem) AND (NomeTabella = Dizionario.Nometabella)"
+        sql = sql & vbCrLf & "           AND (IdAutoNumber < Dizionario.IdAutoNumber)) > 0)"
         cn.Execute(sql)
         Exit Sub
 ' Shows the error, then resumes after the statement that failed.

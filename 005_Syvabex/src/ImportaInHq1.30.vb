@@ -51,13 +51,14 @@ Partial Module ImportaInHq1
         ' The table name is unqualified, so this acts on the database cn is connected to.
         cn.Execute("DELETE  FROM dizionario WHERE budgetitem IS NULL")
 
-        ' Deletes every row whose NomeTabella and budgetitem pair occurs more than once, keeping
-        ' none of them. For example, three rows sharing one pair are all removed.
+        ' Where a NomeTabella and budgetitem pair occurs more than once, keeps the first row (lowest
+        ' IdAutoNumber). For example, of three rows sharing one pair two are removed.
         sql = " DELETE"
         sql = sql & vbCrLf & " FROM   dizionario"
         sql = sql & vbCrLf & " WHERE        ((SELECT        COUNT(budgetitem) AS Expr1"
         sql = sql & vbCrLf & "           FROM   dizionario AS D"
-        sql = sql & vbCrLf & "WHERE      (budgetitem = Dizionario.budgetitem) AND (NomeTabella = Dizionario.Nometabella)) > 1)"
+        sql = sql & vbCrLf & "WHERE      (budgetitem = Dizionario.budgetitem) AND (NomeTabella = Dizionario.Nometabella)"
+        sql = sql & vbCrLf & "           AND (IdAutoNumber < Dizionario.IdAutoNumber)) > 0)"
         cn.Execute(sql)
         AggiornaSynchro(IdSource, "Import in " & DbOut & " Dizionari")
         Exit Sub

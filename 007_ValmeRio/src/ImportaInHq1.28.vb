@@ -55,14 +55,15 @@ Partial Module ImportaInHq1
 
         CreaEseguiSpImport(sSql)
 
-        ' Removes every row of a NomeTabella/budgetitem pair that appears more than once, not all
-        ' rows but one. A NULL budgetitem never matches itself, so such rows are never counted as
-        ' duplicates.
+        ' Of a NomeTabella/budgetitem pair that appears more than once, keeps the first row
+        ' (lowest IdAutoNumber) and removes the others. A NULL budgetitem never matches itself, so
+        ' such rows are never counted as duplicates.
         sql = " DELETE"
         sql = sql & vbCrLf & " FROM            dizionario"
         sql = sql & vbCrLf & " WHERE        ((SELECT        COUNT(budgetitem) AS Expr1"
         sql = sql & vbCrLf & "                             FROM            dizionario AS D"
-        sql = sql & vbCrLf & "                             WHERE        (budgetitem = Dizionario.budgetitem) AND (NomeTabella = Dizionario.Nometabella)) > 1)"
+        sql = sql & vbCrLf & "                             WHERE        (budgetitem = Dizionario.budgetitem) AND (NomeTabella = Dizionario.Nometabella)"
+        sql = sql & vbCrLf & "                             AND (IdAutoNumber < Dizionario.IdAutoNumber)) > 0)"
         cn.Execute(sql)
 
 

@@ -110,8 +110,8 @@ Partial Module ModUpdateDb
             sql = sql & vbCrLf & "Update GruppiCoge Set Number1 = 15 Where IdGruppo = 2426001"
             ' The account and group are deleted only after their entries have been moved by the
             ' updates above, in the same batch.
-            sql = sql & vbCrLf & "DELETE FROM Conti WHERE IdConto = 10025816"
-            sql = sql & vbCrLf & "DELETE FROM GruppiCoge  Where IdGruppo = 1064001"
+            sql = sql & vbCrLf & "DELETE FROM Conti WHERE IdConto = 10025816 and not EXISTS (Select IdConto from partitadoppia where IdConto = Conti.IdConto)"
+            sql = sql & vbCrLf & "DELETE FROM GruppiCoge  Where IdGruppo = 1064001 and not EXISTS (Select idGruppo from partitadoppia where idGruppo = GruppiCoge.idgruppo)"
 
 
             cn.Execute(sql)
@@ -324,14 +324,15 @@ Partial Module ModUpdateDb
         sql = sql & vbCrLf & " ) "
         cn.Execute(sql)
 
-        ' Every row whose budgetitem and NomeTabella pair occurs more than once is deleted. No
-        ' copy of the pair is kept.
+        ' Where a budgetitem and NomeTabella pair occurs more than once, every copy but the first
+        ' (lowest IdAutoNumber) is deleted.
         sql = " DELETE"
         sql = sql & vbCrLf & " FROM   dizionario"
         sql = sql & vbCrLf & " WHERE   ((SELECT        COUNT(budgetitem) AS Expr1"
         sql = sql & vbCrLf & "           FROM   dizionario AS D"
         sql = sql & vbCrLf & "           WHERE (budgetitem = Dizionario.budgetitem) "
-        sql = sql & vbCrLf & "           AND (NomeTabella = Dizionario.Nometabella)) > 1)"
+        sql = sql & vbCrLf & "           AND (NomeTabella = Dizionario.Nometabella)"
+        sql = sql & vbCrLf & "           AND (IdAutoNumber < Dizionario.IdAutoNumber)) > 0)"
         cn.Execute(sql)
 
         ' Italian text falls back to the English text when the Italian is empty or NULL.

@@ -123,9 +123,9 @@ Partial Module ModUpdateDb
         cn.Execute(sql)
 
         '' elimino conto fondo comune risorse
-        sql = "DELETE FROM Conti WHERE IdConto = 10025816"
+        sql = "DELETE FROM Conti WHERE IdConto = 10025816 and not EXISTS (Select IdConto from partitadoppia where IdConto = Conti.IdConto)"
         cn.Execute(sql)
-        sql = "DELETE FROM GruppiCoge  Where IdGruppo = 1064001"
+        sql = "DELETE FROM GruppiCoge  Where IdGruppo = 1064001 and not EXISTS (Select idGruppo from partitadoppia where idGruppo = GruppiCoge.idgruppo)"
         cn.Execute(sql)
 
 
