@@ -250,9 +250,11 @@ Partial Module ModUpdateDb
         sql = sql + vbCrLf + " OR (IdContatto  Between 18000000 AND 18000060)"
         sql = sql + vbCrLf + " OR (IdContatto  Between 20800000 AND 20800006))"
 
-        ' From here on, an error sends the failing statement to SalvaInTxtComando, and execution
+        ' An error in this backup insert or in the DELETE sends the statement to SalvaInTxtComando
+        ' and goes on with the restore, so no contact is deleted without its backup. From the
+        ' restore on, an error sends the failing statement to SalvaInTxtComando, and execution
         ' continues with the next statement.
-        On Error GoTo L0
+        On Error GoTo L1
         cn.Execute(sql)
 
         ' Uses the same filter as the backup insert, except for the ContattiSalva check. Rows that
@@ -306,6 +308,8 @@ Partial Module ModUpdateDb
         sql = sql + vbCrLf + " OR (IdContatto  Between 20800000 AND 20800006))"
         cn.Execute(sql)
 
+Ripristino:
+        On Error GoTo L0
         ' Restores saved contacts whose badge is now referenced in Partitadoppia. IdContatto is
         ' copied back, so the row returns with its old id.
         sql = " INSERT INTO Contatti ("
@@ -433,5 +437,9 @@ L0:
         ' Continues with the statement after the one that raised the error, so the remaining steps
         ' still run.
         Resume Next
+L1:
+        ' Passes the failed statement to SalvaInTxtComando and goes on with the restore.
+        SalvaInTxtComando(sql)
+        Resume Ripristino
     End Sub
 End Module
