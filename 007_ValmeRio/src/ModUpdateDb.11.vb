@@ -62,6 +62,9 @@ Partial Module ModUpdateDb
         ' Matches by IdContatto instead of badge, so it also catches rows whose badge no
         ' longer matches a contact.
         sql = sql & vbCrLf & "                 AND EXISTS (SELECT IdContatto From Contatti WHERE IdContatto = Partitadoppia.IdContatto and idTipoAnagrafica between 22 and 23)"
+        sql = sql & vbCrLf & "                 AND NOT (SELECT IdConto1 from Contatti CO "
+        sql = sql & vbCrLf & "                                  Inner Join Tipoanagrafica TA ON Co.IdTipoanagrafica = Ta.IdTipoanagrafica "
+        sql = sql & vbCrLf & "                         where idContatto = Partitadoppia.IdContatto) IS NULL "
         cn.Execute(sql)
 
 
@@ -87,6 +90,9 @@ Partial Module ModUpdateDb
         sql = sql & vbCrLf & "                 where (idConto = 10025816 OR IdConto IS NULL OR IdConto = 10150540) "
         sql = sql & vbCrLf & "                 and IdContatto > 0"
         sql = sql & vbCrLf & "                 AND EXISTS (SELECT IdContatto From Contatti WHERE IdContatto = Partitadoppia.IdContatto and idTipoAnagrafica between 22 and 23)"
+        sql = sql & vbCrLf & "                 AND NOT (SELECT IdConto from Contatti CO "
+        sql = sql & vbCrLf & "                                   Inner Join Tipoanagrafica TA ON Co.IdTipoanagrafica = Ta.IdTipoanagrafica "
+        sql = sql & vbCrLf & "                          where idContatto = Partitadoppia.IdContatto) IS NULL "
         cn.Execute(sql)
 
         '' azzero i badge per le righe di partner sul conto crediti
