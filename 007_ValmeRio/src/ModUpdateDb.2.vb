@@ -137,6 +137,7 @@ errore:
             ' A keyset cursor with pessimistic locking lets each row be changed in place through
             ' Update while the loop walks the set.
             .Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+            If Err.Number <> 0 Then Exit Sub
             Dim NumeroTransazione As Double
             While Not .EOF
 
