@@ -5,9 +5,10 @@ Partial Module ModUpdateDb
     ''' BustePaga2024. Ordine tells the rows apart: 0 for the slip header with NettoInBusta, 1 for
     ''' slip details, 2 and 5 for standard rows filled from BusteTesta, 3 for standard rows filled
     ''' from Partitadoppia, and 10 for rounding. Every row keeps its slip's IdBusta in Ref_Nr, and
-    ''' errors do not stop the run.
+    ''' errors do not stop the run. Returns True only when every step ran.
     ''' </summary>
-    Public Sub MigraBusteHQ()
+    Public Function MigraBusteHQ() As Boolean
+        Dim bErroreStep As Boolean = False
         ' Dropping a table that does not exist raises an error. Resume Next lets the run go on to
         ' CREATE in that case.
         On Error Resume Next
@@ -779,14 +780,15 @@ Partial Module ModUpdateDb
         sql = sql & vbCrLf & " And IdConto = MigraBuste.IdConto) Is NULL"
         cn.Execute(sql)
         ' There is no NULL test here because IdSedeCompetenza, IdSedeAmm and IdProgettoRendiconto
-        ' are nullable. A transaction with no Partitadoppia rows gets NULL, replacing the value
-        ' set at insert. MAX picks a single value when the ledger rows differ.
+        ' are nullable. A transaction with no Partitadoppia rows keeps the value set at insert.
+        ' MAX picks a single value when the ledger rows differ.
         sql = "UPDATE MigraBuste Set IdSedeCompetenza ="
         sql = sql & vbCrLf & " (Select MAX(IdSedeCompetenza)  "
         sql = sql & vbCrLf & " FROM Partitadoppia "
         sql = sql & vbCrLf & " Where NumeroTransazione = MigraBuste.NumeroTransazione"
         sql = sql & vbCrLf & " And IdSede =MigraBuste.IdSede)"
         sql = sql & vbCrLf & " WHERE Ref_Nr > 0"
+        sql = sql & vbCrLf & " And Exists (Select NumeroTransazione FROM Partitadoppia Where NumeroTransazione = MigraBuste.NumeroTransazione And IdSede =MigraBuste.IdSede)"
         cn.Execute(sql)
 
         '*******************************************************************************
@@ -796,6 +798,7 @@ Partial Module ModUpdateDb
         sql = sql & vbCrLf & " Where NumeroTransazione = MigraBuste.NumeroTransazione"
         sql = sql & vbCrLf & " And IdSede =MigraBuste.IdSede)"
         sql = sql & vbCrLf & " WHERE Ref_Nr > 0"
+        sql = sql & vbCrLf & " And Exists (Select NumeroTransazione FROM Partitadoppia Where NumeroTransazione = MigraBuste.NumeroTransazione And IdSede =MigraBuste.IdSede)"
         cn.Execute(sql)
         '***********************************************
         sql = "UPDATE MigraBuste Set IdProgettoRendiconto ="
@@ -804,6 +807,7 @@ Partial Module ModUpdateDb
         sql = sql & vbCrLf & " Where NumeroTransazione = MigraBuste.NumeroTransazione"
         sql = sql & vbCrLf & " And IdSede =MigraBuste.IdSede)"
         sql = sql & vbCrLf & " WHERE Ref_Nr > 0"
+        sql = sql & vbCrLf & " And Exists (Select NumeroTransazione FROM Partitadoppia Where NumeroTransazione = MigraBuste.NumeroTransazione And IdSede =MigraBuste.IdSede)"
         cn.Execute(sql)
         ' Ordine 2 rows keep IdGruppoD and BT.IdProgetto from the insert. All other rows take
         ' group and project from their IdConto in Conti. This replaces the fixed 10000001 on
@@ -938,16 +942,19 @@ Partial Module ModUpdateDb
         sql = sql & vbCrLf & " WHERE NOT Exists (Select NumeroTransazione FROm BustePaga2024"
         sql = sql & vbCrLf & " WHERE NumeroTransazione= MigraBuste.NumeroTransazione"
         sql = sql & vbCrLf & " AND IdSede=MigraBuste.IdSede)"
-        cn.Execute(sql)
+        If Not bErroreStep Then cn.Execute(sql)
+        MigraBusteHQ = Not bErroreStep
 
-        Exit Sub
+        Exit Function
 ' Resume Next continues with the statement after the one that failed. A failed step is shown and
-' logged, but every later step still runs on whatever the table holds at that point.
+' logged, and every later step still runs on whatever the table holds at that point, except the
+' final copy into BustePaga2024, which is skipped, and the result is False.
 errGest:
+        bErroreStep = True
         MsgBox(Err.Description)
         SalvaInTxtComando(sql)
         Resume Next
-    End Sub
+    End Function
 
 
 End Module

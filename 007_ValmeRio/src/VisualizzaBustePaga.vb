@@ -803,12 +803,12 @@ errtab:
         TraduciFormVisualizzaBustePaga()
 
 
-        ' The migration runs only when F_EseguitaSP reports it has not been done yet, and is then
-        ' recorded. It runs before the combos are filled so their lists reflect the migrated rows.
+        ' The migration runs only when F_EseguitaSP reports it has not been done yet, and is
+        ' recorded only when every step ran, so a failed one runs again at the next opening. It
+        ' runs before the combos are filled so their lists reflect the migrated rows.
         On Error Resume Next
         If F_EseguitaSP("MigraBusteHQ") = False Then
-            MigraBusteHQ()
-            F_EseguoSP("MigraBusteHQ")
+            If MigraBusteHQ() Then F_EseguoSP("MigraBusteHQ")
         End If
 
         CaricaCB(DataCombo1, "SELECT TitoloBreve,ID  From progetti ORDER BY TitoloBreve", "Titolobreve", "id")
