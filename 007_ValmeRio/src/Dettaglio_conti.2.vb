@@ -74,7 +74,7 @@ Partial Friend Class Dettaglio_conti
         sql = sql & vbCrLf & "                            WHERE IsoValuta = (SELECT Descrizione from Valute V "
         sql = sql & vbCrLf & "                            Where id = (SELECT idvalutaReport FROM Progetti Where  Progetti.Id=progettitermine.Id) "
         sql = sql & vbCrLf & "                            And   Inizio =  "
-        sql = sql & vbCrLf & "							       (SELECT Max(inizio) FROM CambiInfoEuro as CI1 Where  Inizio  <=  (SELECT IdDateStart FROM Progetti Where  Progetti.Id=progettitermine.Id) )"
+        sql = sql & vbCrLf & "							       (SELECT Max(inizio) FROM CambiInfoEuro as CI1 Where  Inizio  <=  (SELECT IdDateStart FROM Progetti Where  Progetti.Id=progettitermine.Id) AND CI1.IsoValuta = CI.IsoValuta )"
         sql = sql & vbCrLf & "   ) )"
 
         ' This applies only to this project, and only when its rate is unset (NULL or at most 1).
@@ -89,7 +89,7 @@ Partial Friend Class Dettaglio_conti
         sql = sql & vbCrLf & "                            WHERE IsoValuta = (SELECT Descrizione from Valute V "
         sql = sql & vbCrLf & "                            Where id = (SELECT idvalutaReport FROM Progetti Where  Progetti.Id=progettitermine.Id) "
         sql = sql & vbCrLf & "                            And   Inizio =  "
-        sql = sql & vbCrLf & "	(SELECT Max(inizio) FROM CambiInfoEuro as CI1 Where  Inizio  <=  (SELECT IdDateStart FROM Progetti Where  Progetti.Id=progettitermine.Id) )"
+        sql = sql & vbCrLf & "	(SELECT Max(inizio) FROM CambiInfoEuro as CI1 Where  Inizio  <=  (SELECT IdDateStart FROM Progetti Where  Progetti.Id=progettitermine.Id) AND CI1.IsoValuta = CI.IsoValuta )"
         sql = sql & vbCrLf & "   ) ) IS NULL"
 
         cn.Execute(sql)

@@ -188,7 +188,7 @@ Err_Carica_Progetto:
         sql = sql & vbCrLf & "                            And   Inizio =  "
         ' This takes the CambiInfoEuro rate with the latest Inizio on or before the project's
         ' start date.
-        sql = sql & vbCrLf & "							       (SELECT Max(inizio) FROM CambiInfoEuro as CI1 Where  Inizio  <=  (SELECT IdDateStart FROM Progetti Where  Progetti.Id=progettitermine.Id) )"
+        sql = sql & vbCrLf & "							       (SELECT Max(inizio) FROM CambiInfoEuro as CI1 Where  Inizio  <=  (SELECT IdDateStart FROM Progetti Where  Progetti.Id=progettitermine.Id) AND CI1.IsoValuta = CI.IsoValuta )"
         sql = sql & vbCrLf & "   ) )"
         sql = sql & vbCrLf & " WHERE Not (SELECT idvalutaReport FROM Progetti Where  Progetti.Id=progettitermine.Id)  = 1001 "
 

@@ -119,7 +119,7 @@ Partial Module ModUpdateDb
         sql &= vbCrLf & "                            WHERE IsoValuta = (SELECT Descrizione from Valute V "
         sql &= vbCrLf & "                            Where id = (SELECT idvalutaReport FROM Progetti Where  Progetti.Id=progettitermine.Id) "
         sql &= vbCrLf & "                            And   Inizio =  "
-        sql &= vbCrLf & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & "       (SELECT Max(inizio) FROM CambiInfoEuro as CI1 Where  Inizio  <=  (SELECT IdDateStart FROM Progetti Where  Progetti.Id=progettitermine.Id) )"
+        sql &= vbCrLf & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & "       (SELECT Max(inizio) FROM CambiInfoEuro as CI1 Where  Inizio  <=  (SELECT IdDateStart FROM Progetti Where  Progetti.Id=progettitermine.Id) AND CI1.IsoValuta = CI.IsoValuta )"
         sql &= vbCrLf & "   ) )"
         sql &= vbCrLf & " WHERE Not (SELECT idvalutaReport FROM Progetti Where  Progetti.Id=progettitermine.Id)  = 1001 "
         ' Only rates that are still empty or at most 1 are replaced.
@@ -130,7 +130,7 @@ Partial Module ModUpdateDb
         sql &= vbCrLf & "                            WHERE IsoValuta = (SELECT Descrizione from Valute V "
         sql &= vbCrLf & "                            Where id = (SELECT idvalutaReport FROM Progetti Where  Progetti.Id=progettitermine.Id) "
         sql &= vbCrLf & "                            And   Inizio =  "
-        sql &= vbCrLf & vbTab & "(SELECT Max(inizio) FROM CambiInfoEuro as CI1 Where  Inizio  <=  (SELECT IdDateStart FROM Progetti Where  Progetti.Id=progettitermine.Id) )"
+        sql &= vbCrLf & vbTab & "(SELECT Max(inizio) FROM CambiInfoEuro as CI1 Where  Inizio  <=  (SELECT IdDateStart FROM Progetti Where  Progetti.Id=progettitermine.Id) AND CI1.IsoValuta = CI.IsoValuta )"
         sql &= vbCrLf & "   ) ) IS NULL"
         cn.Execute(sql)
         Exit Sub
@@ -274,7 +274,7 @@ L0:
         sql &= vbCrLf & " from  BustePagaLocoLocalCharges BLC"
         sql &= vbCrLf & " WHERE NOT EXISTS (SELECT IdConto From BustePagaStd2024"
         sql &= vbCrLf & "                      WHERE IdTipoAnagrafica = 7"
-        sql &= vbCrLf & "                      AND IdConto = BLC.IdConto"
+        sql &= vbCrLf & "                      AND IdContoA = BLC.IdConto"
         sql &= vbCrLf & "                      AND IdStato = BLC.IdStato)"
         ' Charges with IdStato 0 are not seeded.
         sql &= vbCrLf & " AND Not IdStato = 0"

@@ -68,7 +68,7 @@ Friend Class Revisione_budget
         sql += vbCrLf & "                            WHERE IsoValuta = (SELECT Descrizione from Valute V "
         sql += vbCrLf & "                            Where id = (SELECT idvalutaReport FROM Progetti Where  Progetti.Id=progettitermine.Id) "
         sql += vbCrLf & "                            And   Inizio =  "
-        sql += vbCrLf & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & "       (SELECT Max(inizio) FROM CambiInfoEuro as CI1 Where  Inizio  <=  (SELECT IdDateStart FROM Progetti Where  Progetti.Id=progettitermine.Id) )"
+        sql += vbCrLf & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & "       (SELECT Max(inizio) FROM CambiInfoEuro as CI1 Where  Inizio  <=  (SELECT IdDateStart FROM Progetti Where  Progetti.Id=progettitermine.Id) AND CI1.IsoValuta = CI.IsoValuta )"
         sql += vbCrLf & "   ) )"
         sql += vbCrLf & " WHERE Not (SELECT idvalutaReport FROM Progetti Where  Progetti.Id=progettitermine.Id)  = 1001 "
         sql += vbCrLf & " AND  (TassoBudget<=1 OR TassoBudget IS NULL)"
