@@ -74,6 +74,7 @@ Partial Module ModUpdateDb
         sql &= vbCrLf & " GROUP BY C.idProgetto, progetti.Description"
 
         rs.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+        If rs.State = ADODB.ObjectStateEnum.adStateClosed Then Exit Sub
         Do While Not rs.EOF
             ' The project Description is used directly as the table name. If it is not an existing
             ' table with an IDConto column, the statement fails and that project is skipped.
