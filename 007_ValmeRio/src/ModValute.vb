@@ -7,8 +7,10 @@ Module ModValute
         With rrcd1
             .Open("valute", cn, adOpenKeyset, adLockPessimistic)
             While Not .EOF
-                .Fields("descrizione").Value = Trim(.Fields("descrizione").Value)
-                .Update()
+                If Not IsDBNull(.Fields("descrizione").Value) Then
+                    .Fields("descrizione").Value = Trim(.Fields("descrizione").Value)
+                    .Update()
+                End If
                 .MoveNext()
             End While
             .Close()
@@ -55,6 +57,7 @@ Module ModValute
 
         ' The imported table name ends with this computer's name.
         rs_conv.Open("InforEuro" & ApriDbSede.NomePc, cn)
+        If rs_conv.State = ADODB.ObjectStateEnum.adStateClosed Then Exit Sub
         While Not rs_conv.EOF
             sql = "select "
             sql = sql & vbCrLf & " * from stati"
@@ -63,16 +66,16 @@ Module ModValute
             ' match is by substring.
             sql = sql & vbCrLf & " descstato like '%" & Replace(rs_conv("col001").Value & "", "'", "''") & "%'"
             rs_stato.Open(sql, cn, adOpenKeyset, adLockPessimistic)
-            ApriDbSede.Stringa = rs_stato("DescStato").Value
-
-            rs_stato("IsoValuta").Value = Trim(rs_stato("IsoValuta").Value)
             If Not rs_stato.EOF Then
-                rs_stato("IsoValuta").Value = Trim(rs_conv("col003").Value)
-            Else
                 ApriDbSede.Stringa = rs_stato("DescStato").Value
 
+                rs_stato("IsoValuta").Value = Trim(rs_stato("IsoValuta").Value)
+                rs_stato("IsoValuta").Value = Trim(rs_conv("col003").Value)
+                rs_stato.Update()
+            Else
+                ApriDbSede.Stringa = rs_conv("col001").Value & ""
+
             End If
-            rs_stato.Update()
 
             rs_stato.Close()
             rs_conv.MoveNext()
