@@ -162,6 +162,8 @@ Module ModuleBilanci
             ' 16. i always holds the last row used, and every writer increments it before or after
             ' writing.
             i = 6
+            RigaAttivo = 0
+            RigaPassivo = 0
 
             While Not rrcd1.EOF
                 With rrcd1
@@ -252,11 +254,13 @@ Module ModuleBilanci
             TotaleQuadro()
 
             ' The balance-sheet result goes one row below the last total. RigaAttivo and
-            ' RigaPassivo are module fields that are never reset. If a section never closed, they
-            ' hold 0 or a row from an earlier run.
-            Stringa = "=E" & RigaAttivo & "-E" & RigaPassivo
-            MyXl.Application.Cells.Item(i + 1, 5).value = Stringa
-            MyXl.Application.Cells.Item(i + 1, 2).value = "Utile (Perdita) Esercizio (Patrimoniale) "
+            ' RigaPassivo are cleared at the start of each run, and the row is written only
+            ' when both sections closed.
+            If RigaAttivo > 0 And RigaPassivo > 0 Then
+                Stringa = "=E" & RigaAttivo & "-E" & RigaPassivo
+                MyXl.Application.Cells.Item(i + 1, 5).value = Stringa
+                MyXl.Application.Cells.Item(i + 1, 2).value = "Utile (Perdita) Esercizio (Patrimoniale) "
+            End If
         End If
 L0:
         Close_rrcd()
@@ -398,6 +402,8 @@ L2:
 
             ' Set after IntestaFoglio, whose loops reuse i.
             i = 6
+            RigaAttivo = 0
+            RigaPassivo = 0
 
             While Not rrcd1.EOF
                 With rrcd1
@@ -480,9 +486,11 @@ L2:
             TotaleQuadro()
 
             ' Attivo minus Passivo, one row below the last total.
-            Stringa = "=E" & RigaAttivo & "-E" & RigaPassivo
-            MyXl.Application.Cells.Item(i + 1, 5).value = Stringa
-            MyXl.Application.Cells.Item(i + 1, 2).value = "Utile (Perdita) Esercizio (Patrimoniale) "
+            If RigaAttivo > 0 And RigaPassivo > 0 Then
+                Stringa = "=E" & RigaAttivo & "-E" & RigaPassivo
+                MyXl.Application.Cells.Item(i + 1, 5).value = Stringa
+                MyXl.Application.Cells.Item(i + 1, 2).value = "Utile (Perdita) Esercizio (Patrimoniale) "
+            End If
         End If
 L0:
         Close_rrcd()
@@ -748,10 +756,10 @@ L2:
         ' The section total goes in column E and sums column C from the section's first row to
         ' this row. Partial totals go in column D, so a column C range never picks up another
         ' total.
-        Stringa = "=somma(C" & RigaInizioQuadro & ":C" & i & ")"
+        Stringa = "=SUM(C" & RigaInizioQuadro & ":C" & i & ")"
         MyXl.Application.Cells.Item(i, 5).value = Stringa
         MyXl.Application.Cells.Item(i, 2).value = "Totale  " & memoryQuadro
-        Stringa = "=somma(G" & RigaInizioQuadro & ":G" & i & ")"
+        Stringa = "=SUM(G" & RigaInizioQuadro & ":G" & i & ")"
         MyXl.Application.Cells.Item(i, 9).value = Stringa
         If memoryQuadro = "Patrimonio Attivo" Then
             RigaAttivo = i
@@ -791,11 +799,13 @@ L2:
 
                 End With
             Next N
-            Stringa = "=E" & RigaAttivo & "-E" & RigaPassivo
-            MyXl.Application.Cells.Item(i, 5).value = Stringa
-            Stringa = "=I" & RigaAttivo & "-I" & RigaPassivo
-            MyXl.Application.Cells.Item(i, 9).value = Stringa
-            MyXl.Application.Cells.Item(i, 2).value = "Utile (Perdita) Esercizio  "
+            If RigaAttivo > 0 Then
+                Stringa = "=E" & RigaAttivo & "-E" & RigaPassivo
+                MyXl.Application.Cells.Item(i, 5).value = Stringa
+                Stringa = "=I" & RigaAttivo & "-I" & RigaPassivo
+                MyXl.Application.Cells.Item(i, 9).value = Stringa
+                MyXl.Application.Cells.Item(i, 2).value = "Utile (Perdita) Esercizio  "
+            End If
         End If
         If memoryQuadro = "Proventi" Then
             RigaProventi = i
@@ -879,21 +889,22 @@ L2:
 
         MyXl.Application.Cells.Item(i, 1).value = memoryIdCodice
         ' Code totals go in column D for the current year and column H for the prior year.
-        Stringa = "=somma(C" & RigaInizioIdCodice & ":C" & i & ")"
+        Stringa = "=SUM(C" & RigaInizioIdCodice & ":C" & i & ")"
         MyXl.Application.Cells.Item(i, 4).value = Stringa
-        Stringa = "=somma(G" & RigaInizioIdCodice & ":G" & i & ")"
+        Stringa = "=SUM(G" & RigaInizioIdCodice & ":G" & i & ")"
         MyXl.Application.Cells.Item(i, 8).value = Stringa
         MyXl.Application.Cells.Item(i, 2).value = "Totale  " & memoryIdCodice & " " & MemoryConto
 
     End Sub
     ''' <summary>
-    ''' Writes on the current row without advancing first, then advances. The group partial totals
-    ''' go in columns D and H.
+    ''' Writes on the current row, first moving down when column B of that row is already used,
+    ''' then advances. The group partial totals go in columns D and H.
     ''' </summary>
     Private Sub TotaleGruppi()
         If IsNothing.IsNt(memoryGruppi) Then Exit Sub
 
         If IsNothing.IsNt(RigaInizioGruppi) Then Exit Sub
+        If Not IsNothing.IsNt(MyXl.Application.Cells.Item(i, 2).value) Then i = i + 1
 
 
         For N = 1 To 9
@@ -909,9 +920,9 @@ L2:
 
             End With
         Next N
-        Stringa = "=somma(C" & RigaInizioGruppi & ":C" & i & ")"
+        Stringa = "=SUM(C" & RigaInizioGruppi & ":C" & i & ")"
         MyXl.Application.Cells.Item(i, 4).value = Stringa
-        Stringa = "=somma(G" & RigaInizioGruppi & ":G" & i & ")"
+        Stringa = "=SUM(G" & RigaInizioGruppi & ":G" & i & ")"
         MyXl.Application.Cells.Item(i, 8).value = Stringa
         MyXl.Application.Cells.Item(i, 2).value = "Totale  " & memoryGruppi
         i = i + 1
@@ -940,9 +951,9 @@ L2:
 
             End With
         Next N
-        Stringa = "=somma(C" & RigaInizioArea & ":C" & i & ")"
+        Stringa = "=SUM(C" & RigaInizioArea & ":C" & i & ")"
         MyXl.Application.Cells.Item(i, 4).value = Stringa
-        Stringa = "=somma(G" & RigaInizioArea & ":G" & i & ")"
+        Stringa = "=SUM(G" & RigaInizioArea & ":G" & i & ")"
         MyXl.Application.Cells.Item(i, 8).value = Stringa
         MyXl.Application.Cells.Item(i, 2).value = "Totale  " & CaricaValore("areebilanci", "descrizione", "idareabil", MemoryArea)
         i = i + 1
@@ -967,9 +978,9 @@ L2:
             End With
         Next N
 
-        Stringa = "=somma(C" & RigaInizioSottoGruppi & ":C" & i & ")"
+        Stringa = "=SUM(C" & RigaInizioSottoGruppi & ":C" & i & ")"
         MyXl.Application.Cells.Item(i, 4).value = Stringa
-        Stringa = "=somma(G" & RigaInizioSottoGruppi & ":G" & i & ")"
+        Stringa = "=SUM(G" & RigaInizioSottoGruppi & ":G" & i & ")"
         MyXl.Application.Cells.Item(i, 8).value = Stringa
         MyXl.Application.Cells.Item(i, 2).value = "Totale  " & memorySottoGruppi
         For N = 1 To 9
