@@ -96,15 +96,15 @@ Partial Module ModuleBilancioAllegati
             ' row is 10.
             Riga = Riga + 1
             rigapartenza = Riga
-            Do Until rrcd1.EOF
+            Do
                 Riga = Riga + 1
                 GestisciExcel.MyXl.Application.Cells(Riga, 1).Select()
 
                 With rrcd1
-                    ' Closes the previous project's block when the project id changes. Everything
-                    ' inside uses IdProgetto10, which still holds the previous row's id until it
-                    ' is reassigned further down.
-                    If Not IsNt(IdProgetto10) And Not IdProgetto10 = .Fields("idprogettorendiconto").Value Then
+                    ' Closes the previous project's block when the project id changes or the rows
+                    ' run out. Everything inside uses IdProgetto10, which still holds the previous
+                    ' row's id until it is reassigned further down.
+                    If Not IsNt(IdProgetto10) And (.EOF OrElse Not IdProgetto10 = .Fields("idprogettorendiconto").Value) Then
                         Riga = Riga + 1
                         ' For example, with rigapartenza 9 and details in rows 10 to 12, this
                         ' writes "=sum(D9:E12)" into G13.
@@ -158,19 +158,21 @@ Partial Module ModuleBilancioAllegati
                         rrcd2.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic, ADODB.CommandTypeEnum.adCmdDefault)
                         ' The income row is written only when the query returns a row with a
                         ' non-null sum, and it leaves one blank row before it.
-                        If Not rrcd2.EOF And Not IsNt(rrcd2.Fields("parzialeeuroConto").Value) Then
+                        If Not rrcd2.EOF AndAlso Not IsNt(rrcd2.Fields("parzialeeuroConto").Value) Then
                             Riga = Riga + 2
                             ' From here on a failing statement is skipped and execution carries on
                             ' with the next line.
                             On Error Resume Next
 
-                            GestisciExcel.MyXl.Application.Cells(Riga, 2).Value = rrcd2.Fields("titolobreve").Value
-                            GestisciExcel.MyXl.Application.Cells(Riga, 3).Value = rrcd2.Fields("Dettagli").Value
+                            GestisciExcel.MyXl.Application.Cells(Riga, 2).Value = rrcd2.Fields("Dettagli").Value
+                            GestisciExcel.MyXl.Application.Cells(Riga, 3).Value = rrcd2.Fields("Nomeconto").Value
                             ' The income amount goes in column F, which feeds the totals, and is
                             ' repeated in G.
                             GestisciExcel.MyXl.Application.Cells(Riga, 6).Value = rrcd2.Fields("parzialeeuroConto").Value
                             GestisciExcel.MyXl.Application.Cells(Riga, 7).Value = rrcd2.Fields("parzialeeuroConto").Value
-                            GestisciExcel.MyXl.Application.Cells(Riga, i).Font.Bold = True
+                            For i = 1 To 7
+                                GestisciExcel.MyXl.Application.Cells(Riga, i).Font.Bold = True
+                            Next i
                         End If
 
                         Riga = Riga + 1
@@ -199,11 +201,12 @@ Partial Module ModuleBilancioAllegati
                         rigapartenza = Riga
                     End If
                 End With
+                If rrcd1.EOF Then Exit Do
                 GestisciExcel.MyXl.Application.Cells(Riga, 2).Value = rrcd1.Fields("titolobreve").Value
                 GestisciExcel.MyXl.Application.Cells(Riga, 3).Value = rrcd1.Fields("Dettagli").Value
                 ' Positive amounts count as funds received. Zero, negative or null amounts go to
                 ' the exchange/loan column.
-                If Not IsNt(rrcd1.Fields("parzialeeuroConto").Value) And rrcd1.Fields("parzialeeuroConto").Value > 0 Then
+                If Not IsNt(rrcd1.Fields("parzialeeuroConto").Value) AndAlso rrcd1.Fields("parzialeeuroConto").Value > 0 Then
                     GestisciExcel.MyXl.Application.Cells(Riga, 4).Value = rrcd1.Fields("parzialeeuroConto").Value    ' scrivi fondi ricevuti
                 Else
                     GestisciExcel.MyXl.Application.Cells(Riga, 5).Value = rrcd1.Fields("parzialeeuroConto").Value   ' ---------- oppure scrivi i cambi
