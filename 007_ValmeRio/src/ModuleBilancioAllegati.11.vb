@@ -112,7 +112,7 @@ Partial Module ModuleBilancioAllegati
 
 
                 ' Positive amounts go to column D. Null, zero and negative amounts go to column E.
-                If IsNt(rrcd1.Fields("parzialeeuroConto").Value) = False And rrcd1.Fields("parzialeeuroConto").Value > 0 Then
+                If IsNt(rrcd1.Fields("parzialeeuroConto").Value) = False AndAlso rrcd1.Fields("parzialeeuroConto").Value > 0 Then
                     MyXl.Application.Cells(Riga, 4).Value = rrcd1.Fields("parzialeeuroConto").Value
                 Else
                     MyXl.Application.Cells(Riga, 5).Value = rrcd1.Fields("parzialeeuroConto").Value
@@ -124,6 +124,15 @@ Partial Module ModuleBilancioAllegati
 
                 rrcd1.MoveNext()
             Loop
+            Riga += 1
+            Stringa = "=sum(D" & idprogettoR & ":E" & Riga - 1 & ") "
+            MyXl.Application.Cells(Riga, 6).Value = Stringa
+            MyXl.Application.Cells(Riga, 2).Value = "Totale  "
+            For Colonna As Integer = 1 To 6
+                MyXl.Application.Cells(Riga, Colonna).Font.Bold = True
+                MyXl.Application.Cells(Riga, Colonna).Select()
+                MyXl.Application.Selection.Interior.ColorIndex = 36
+            Next
         End If
 fine:
 
