@@ -110,8 +110,8 @@ Partial Module ModuleBilancioAllegati
 
 
         ' Errors raised before this line are not trapped and go back to the caller. From here on
-        ' any error jumps to Errore, which resumes at the statement after the one that failed, so
-        ' a failed query or cell write leaves cells blank and the export goes on.
+        ' any error jumps to Errore, which closes the recordsets and raises the error again, so
+        ' a failed query or cell write reaches the caller.
         On Error GoTo Errore
 
         rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic, ADODB.CommandTypeEnum.adCmdUnspecified)
@@ -837,10 +837,14 @@ Partial Module ModuleBilancioAllegati
 
         MyXl.Application.Visible = False
         Exit Sub
-' Each trapped error resumes at the statement after the one that failed, so a failure in one
-' project's query leaves that row's cell as it was and the loop goes on to the next project.
+' Each trapped error closes the recordsets and is raised again, so the caller sees the failure
+' instead of a sheet with blank or stale cells.
 Errore:
-        Resume Next
+        Dim NumeroErrore As Integer = Err.Number
+        Dim OrigineErrore As String = Err.Source
+        Dim DescrizioneErrore As String = Err.Description
+        Close_rrcd()
+        Err.Raise(NumeroErrore, OrigineErrore, DescrizioneErrore)
 
     End Sub
 End Module
