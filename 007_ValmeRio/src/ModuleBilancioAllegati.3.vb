@@ -84,9 +84,8 @@ Partial Module ModuleBilancioAllegati
         sql &= vbCrLf & " gruppicoge.Sottogruppi,"
         sql &= vbCrLf & " gruppicoge.dettagli "
 
-        ' From here on any runtime error jumps to errorino, whose Resume Next continues at the
-        ' following statement, so a failing query or cell write leaves gaps in the sheet instead
-        ' of stopping the export.
+        ' From here on any runtime error jumps to errorino, which closes the recordsets and passes
+        ' the error to the caller, so a failing query or cell write stops the export.
         On Error GoTo errorino
         rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If rrcd1.EOF = True Then
@@ -607,8 +606,10 @@ Partial Module ModuleBilancioAllegati
         MyXl.Application.Visible = False
         Exit Sub
 errorino:
-        ' Resumes at the statement after the one that failed.
-        Resume Next
+        ' Closes the recordsets and passes the error on to the caller.
+        Dim errore As Exception = Err.GetException()
+        Close_rrcd()
+        Throw errore
 
     End Sub
 

@@ -72,9 +72,8 @@ Partial Module ModuleBilancioAllegati
         sql = sql & vbCrLf & " gruppicoge.Gruppi, "
         sql = sql & vbCrLf & " gruppicoge.Sottogruppi,"
         sql = sql & vbCrLf & " gruppicoge.dettagli "
-        ' Any runtime error from here jumps to L0, whose Resume Next continues after the failing
-        ' statement, so a failed query or cell write leaves gaps in the sheet instead of stopping
-        ' the export.
+        ' Any runtime error from here jumps to L0, which closes the recordsets and passes the
+        ' error to the caller, so a failed query or cell write stops the export.
         On Error GoTo L0
         rrcd1.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         If rrcd1.EOF Then
@@ -552,6 +551,8 @@ EL5:
         MyXl.Application.Visible = False
         Exit Sub
 L0:
-        Resume Next
+        Dim errore As Exception = Err.GetException()
+        Close_rrcd()
+        Throw errore
     End Sub
 End Module
