@@ -26,6 +26,7 @@ Partial Module ModuleBilancioAllegati
         Dim CTR As Integer
         Dim Totale As Double
         Dim memoria_c As String
+        Dim CambioProgetto As Boolean
         Dim SP_Mastri_First As Integer
         Dim InizioAnno As Date
         Dim DataMassimale As Date
@@ -66,7 +67,7 @@ Partial Module ModuleBilancioAllegati
 
 
         InizioAnno = DateSerial(Year(DataFine), 1, 1)
-        sql = sql + vbNewLine & " where           "
+        sql = vbNewLine & " where           "
 
         sql = sql + vbNewLine & "   ( "
         sql = sql + vbNewLine & "    (progetti.IdDateStart < " & MinoreStringaData(DataFine) & ")"
@@ -76,6 +77,7 @@ Partial Module ModuleBilancioAllegati
         sql = sql + vbNewLine & "   (progetti.IdDateProroga > " & MaggioreStringaData(InizioAnno) & " )"
 
         sql = sql + vbNewLine & "    )"
+        TblInput = TblInput & sql
 
 
         TblInput = TblInput & " GROUP BY "
@@ -259,9 +261,11 @@ Partial Module ModuleBilancioAllegati
                 ' Each record gets a new row here, before any project or currency title rows are
                 ' inserted above it.
                 ContCol = ContCol + 1
+                CambioProgetto = False
                 '
                 If IsNt(memoria_b) Or memoria_b <> Tbl.Fields(0).Value Then
                     memoria_b = Tbl.Fields(0).Value
+                    CambioProgetto = True
                     MyXl.Application.Cells(ContCol, 1).Select()
 
                     MyXl.Application.Cells(ContCol, 1).Font.Bold = True
@@ -315,7 +319,7 @@ Partial Module ModuleBilancioAllegati
                 '
                 '
                 '
-                If Not IsNt(memoria_c) And memoria_c <> Tbl.Fields(1).Value Then
+                If Not IsNt(memoria_c) And (memoria_c <> Tbl.Fields(1).Value Or CambioProgetto) Then
 
                     ' Closes the previous currency group. Here ContCol already points at the row
                     ' the current record was going to use, which is left blank. Example: title at
