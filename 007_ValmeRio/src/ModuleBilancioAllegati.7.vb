@@ -38,12 +38,12 @@ Partial Module ModuleBilancioAllegati
       sql = " SELECT"
       sql = sql & vbCrLf & " progetti.Id, "
       sql = sql & vbCrLf & " progetti.titolobreve as Dettagli, "
-      ' This subquery does not filter by project, so every row shows the same account name.
-      sql = sql & vbCrLf & " (select Nomeconto "
+      ' This subquery returns one account name of the stock group for each project.
+      sql = sql & vbCrLf & " (select max(Nomeconto) "
       sql = sql & vbCrLf & " from TmpBilancio "
       sql = sql & vbCrLf & " where "
       sql = sql & vbCrLf & " TmpBilancio.idgruppocoge=" & Id_GruppoRimanenze()
-      sql = sql & vbCrLf & " group by Nomeconto "
+      sql = sql & vbCrLf & " and TmpBilancio.idprogettorendiconto = progetti.Id "
       sql = sql & vbCrLf & " ) as Nomeconto,"
       sql = sql & vbCrLf & " case when (select sum(ParzialeEuroConto) as expr1 "
       sql = sql & vbCrLf & " from TmpBilancio "
