@@ -53,7 +53,7 @@ Partial Module ModuleBilancioAllegati
         sql = " SELECT"
         sql = sql & vbCrLf & " partitadoppia.idprogettorendiconto, "
         sql = sql & vbCrLf & " progetti.titolobreve as Dettagli, "
-        sql = sql & vbCrLf & " gruppicoge.dettagli as Nomeconto, "
+        sql = sql & vbCrLf & " min(gruppicoge.dettagli) as Nomeconto, "
         sql = sql & vbCrLf & " sum(europrelievi-eurodepositi) as ParzialeEuroConto "
         sql = sql & vbCrLf & " FROM "
         sql = sql & vbCrLf & " partitadoppia "
@@ -90,11 +90,10 @@ Partial Module ModuleBilancioAllegati
         sql = sql & vbCrLf & "   and "
         sql = sql & vbCrLf & "   (progetti.IdDateProroga > " & MaggioreStringaData(Datainizio) & " )"
         sql = sql & vbCrLf & "    )"
-        ' Rows are grouped per project and gruppicoge group. A project with income in several
-        ' groups gives several rows, and the whole block below runs once for each of them.
+        ' Rows are grouped per project only. A project with income in several groups still
+        ' gives one row, and the whole block below runs once for it.
         sql = sql & vbCrLf & " group BY "
         sql = sql & vbCrLf & " partitadoppia.idprogettorendiconto, "
-        sql = sql & vbCrLf & " gruppicoge.dettagli,"
         sql = sql & vbCrLf & " progetti.titolobreve "
         sql = sql & vbCrLf & " ORDER BY "
         sql = sql & vbCrLf & " progetti.titolobreve, "
