@@ -162,6 +162,7 @@ uscita:
 
 Errore1:
 ErroreOneriLettura:
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
         Resume uscita
 
     End Sub
