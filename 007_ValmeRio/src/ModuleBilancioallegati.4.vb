@@ -307,22 +307,49 @@ Partial Module ModuleBilancioAllegati
         End While
         ' The loop completes a project only when the next one begins, so the last project's
         ' accounts, totals and income are written here, with Progetto still holding its id. Its
-        ' account totals come from tmpbilancio, filtered only by group code and project.
+        ' account totals use the same filters as those of the other projects.
         Riga = Riga + 1
         sql = " SELECT"
         sql = sql & vbCrLf & " gruppicoge.idgruppi,"
         sql = sql & vbCrLf & " gruppicoge.Gruppi, "
         sql = sql & vbCrLf & " gruppicoge.Sottogruppi,"
         sql = sql & vbCrLf & " gruppicoge.dettagli as Nomeconto, "
-        sql = sql & vbCrLf & " sum(tmpbilancio.ParzialeEuroConto) as ParzialeEuroConto "
+        sql = sql & vbCrLf & " sum(Europrelievi-eurodepositi) as ParzialeEuroConto "
         sql = sql & vbCrLf & " FROM "
-        sql = sql & vbCrLf & " tmpbilancio "
+        sql = sql & vbCrLf & " partitadoppia "
         sql = sql & vbCrLf & " INNER JOIN gruppicoge "
-        sql = sql & vbCrLf & " ON tmpbilancio.idgruppocoge = gruppicoge.Idgruppo "
+        sql = sql & vbCrLf & " ON partitadoppia.idgruppo = gruppicoge.Idgruppo "
         sql = sql & vbCrLf & " where "
-        sql = sql & vbCrLf & " ( gruppicoge.idgruppi like  'A.1%' )"
+        sql = sql & vbCrLf & " ( gruppicoge.idgruppi like 'A.1%' )"
         sql = sql & vbCrLf & " and "
-        sql = sql & vbCrLf & " idprogettorendiconto = " & Progetto
+        sql = sql & vbCrLf & " (gruppicoge.Idmacro=1)"
+        sql = sql & vbCrLf & " and not (partitadoppia.idconto =" & Id_ContoProventi() & " )"
+        sql = sql & vbCrLf & " and "
+        sql = sql & vbCrLf & " partitadoppia.idprogettorendiconto = " & Progetto
+        sql = sql & vbCrLf & " and "
+        sql = sql & vbCrLf & " partitadoppia.datatransazione between  " & StringaData(Datainizio) & " and " & StringaData(DataFine)
+        sql = sql & vbCrLf & " and (NOT EXISTS"
+        sql = sql & vbCrLf & " (SELECT  IdConto FROM  Partitadoppia AS B"
+        sql = sql & vbCrLf & "  WHERE"
+        sql = sql & vbCrLf & " (B.numerotransazione = partitadoppia.numerotransazione"
+        sql = sql & vbCrLf & " and B.idsede = partitadoppia.idsede)"
+        sql = sql & vbCrLf & " and ("
+        sql = sql & vbCrLf & " b.idconto = " & Id_contoApertura()
+        sql = sql & vbCrLf & " or"
+        sql = sql & vbCrLf & " b.idconto = " & Id_contoChiusuraP()
+        sql = sql & vbCrLf & " or"
+        sql = sql & vbCrLf & " b.idconto = " & Id_contoChiusuraE()
+        sql = sql & vbCrLf & " or"
+        sql = sql & vbCrLf & " b.idconto = " & Id_PatrApportoCParte()
+        sql = sql & vbCrLf & " or"
+        sql = sql & vbCrLf & " b.idconto = " & Id_PatrApportoONG()
+        sql = sql & vbCrLf & " or"
+        sql = sql & vbCrLf & " b.idconto = " & Id_PatrApportoTerzi()
+        sql = sql & vbCrLf & " or"
+        sql = sql & vbCrLf & " b.idconto = " & Id_PatrApportoPrivati()
+        sql = sql & vbCrLf & " or"
+        sql = sql & vbCrLf & " b.idconto = " & Id_PatrApportoDonor()
+        sql = sql & vbCrLf & "))) "
         sql = sql & vbCrLf & " group BY "
         sql = sql & vbCrLf & " gruppicoge.idgruppi,"
         sql = sql & vbCrLf & " gruppicoge.Gruppi, "
@@ -333,7 +360,7 @@ Partial Module ModuleBilancioAllegati
         sql = sql & vbCrLf & " gruppicoge.Gruppi, "
         sql = sql & vbCrLf & " gruppicoge.Sottogruppi,"
         sql = sql & vbCrLf & " gruppicoge.dettagli,"
-        sql = sql & vbCrLf & " ParzialeEuroConto desc "
+        sql = sql & vbCrLf & " sum(europrelievi-eurodepositi) desc "
         RigaConti = RigaCat
         rrcd2.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         While rrcd2.EOF = False
