@@ -430,7 +430,9 @@ L0:
                 Ssql = Ssql & " and "
                 Ssql = Ssql & " ( idcontatto =" & C_Contatto & " ) "
             End If
-            ' Ascending order puts the smallest value first, and only that first row is read.
+            ' Entries with a NULL project id are left out. Ascending order puts the smallest value
+            ' first, and only that first row is read.
+            Ssql = Ssql & " and IdProgettoRendiconto is not null"
             Ssql = Ssql & " Order by  Con"
 
             .Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
@@ -769,6 +771,8 @@ L0:
             Ssql = Ssql & " from partitadoppia  "
             Ssql = Ssql & " where "
             Ssql = Ssql & " datatransazione between " & StringaData(DataInizio) & " and " & StringaData(DataFine)
+            ' Entries with a NULL project id are left out, so the first row read is the lowest.
+            Ssql = Ssql & " and IdProgettoRendiconto is not null"
             If Not IsNt(C_Contatto) Then
                 Ssql = Ssql & " and "
                 Ssql = Ssql & " ( idcontatto =" & C_Contatto & " ) "
