@@ -574,7 +574,7 @@ Partial Module ModuleTraduzioni
                 Return "Quiere reemplazar información?"
 
             Case "PO"
-                Return "Você deseja substituir taxas de câmbio?"
+                Return "Você deseja substituir informações?"
 
             Case "FR"
                 Return "Voulez-vous remplacer les informations? "

@@ -61,7 +61,7 @@ Partial Module ModuleTraduzioni
             Case "ES"
                 Return "Quiere reemplazar información?"
             Case "PO"
-                Return "Você deseja substituir taxas de câmbio?"
+                Return "Você deseja substituir informações?"
             Case "FR"
                 Return "Voulez-vous remplacer les informations? "
             Case Else
