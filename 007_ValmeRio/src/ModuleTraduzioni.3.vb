@@ -16,9 +16,9 @@ Partial Module ModuleTraduzioni
             Case "ES"
                 Return "<Ctrl> + S para Sí "
             Case "PO"
-                Return "<Ctrl> + Y para Sim "
+                Return "<Ctrl> + S para Sim "
             Case "FR"
-                Return "<Ctrl> + Y pour oui "
+                Return "<Ctrl> + S pour oui "
 
         End Select
         ' The trailing spaces are part of the returned text throughout this module. Trimming them
