@@ -230,7 +230,7 @@ Partial Module ModuleTraduzioni
             Case "FR"
                 S_AskSoloMail = "Devrais-je extraire seulement ceux-ci avec l'adresse e-mail?"
             Case Else
-                S_AskSoloMail = "Vuoi estrarre solo quelli che non hanno la Posta Elettronica?"
+                S_AskSoloMail = "Vuoi estrarre solo quelli che hanno la Posta Elettronica?"
         End Select
     End Function
     Public Function S_AskEsisteSostituisco() As String
@@ -424,11 +424,11 @@ Partial Module ModuleTraduzioni
             Case "EN"
                 S_WrongBalance = "Balance differs from Zero!!! "
             Case "ES"
-                S_WrongBalance = "Fecha incorrecta!!! "
+                S_WrongBalance = "El saldo difiere de cero!!! "
             Case "PO"
-                S_WrongBalance = "Data errada!!! "
+                S_WrongBalance = "O saldo difere de zero!!! "
             Case "FR"
-                S_WrongBalance = "Date incorrecte!!! "
+                S_WrongBalance = "Le solde diffère de zéro!!! "
             Case Else
                 S_WrongBalance = "Manca la quadratura!!! "
         End Select
@@ -482,11 +482,11 @@ Partial Module ModuleTraduzioni
         On Error Resume Next
         Select Case Id_LinguaClient
             Case "EN"
-                S_SicuroCancella = "Are you sure you wont delete? "
+                S_SicuroCancella = "Are you sure you want to delete? "
             Case "ES"
-                S_SicuroCancella = "Seguro que usted no elimina? "
+                S_SicuroCancella = "Seguro que desea eliminar? "
             Case "PO"
-                S_SicuroCancella = "Tem certeza de que não vai apagar? "
+                S_SicuroCancella = "Tem certeza de que deseja apagar? "
             Case "FR"
                 S_SicuroCancella = "Etes-vous sûr de supprimer? "
             Case Else
