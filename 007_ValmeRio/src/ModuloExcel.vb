@@ -13,18 +13,20 @@ Module ModuloExcel
         On Error Resume Next
         MyXl.Application.Visible = False
         MyXl.Application.Visible = True
-        On Error GoTo L1
+        On Error GoTo L2
         xlBook.Close(True)
         Stringa = Err.Number
-        On Error GoTo L1
+        On Error GoTo L2
         xlBook = Nothing
         MyXl.Application.Quit()
         MyXl = Nothing
         Stringa = Err.Number
         On Error GoTo L1
-        MyXl.Application.Quit()
+        If Not MyXl Is Nothing Then MyXl.Application.Quit()
+        Exit Function
         ' Resume re-runs the statement that raised the error. With iTries checked against 5, at
         ' most four retries happen before the final attempt to quit.
+L2:
         Select Case Err.Number
             Case 440
                 iTries = iTries + 1
