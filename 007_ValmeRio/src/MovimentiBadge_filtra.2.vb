@@ -115,7 +115,7 @@ Partial Friend Class MovimentiBadge_filtra
         sql = sql & vbCrLf & "  P.IdValuta, "
         sql = sql & vbCrLf & "  valute.Descrizione"
 
-        CaricaValoriControlli.CaricaCB(DCValute, sql, "descrizione", "id")
+        CaricaValoriControlli.CaricaCB(DCValute, sql, "descrizione", "idValuta")
         DCValute.Text = CaricaValoriControlli.CaricaValore("valute", "descrizione", "id", C_Valuta)
 
     End Sub
