@@ -15,6 +15,14 @@ Partial Friend Class MovimentiBadge_filtra
 
             If IsNt(DataGrid1.Rows.Count) Then Exit Sub
 
+            ' A date that cannot be read would leave its condition out of the query, so no
+            ' balance is shown instead.
+            If (IsNt(DataInizio.Text) = False And Not IsDate(DataInizio.Text)) Or (IsNt(DataFine.Text) = False And Not IsDate(DataFine.Text)) Then
+                s_euro.Text = ""
+                s_locale.Text = ""
+                Exit Sub
+            End If
+
             ' These are form-level fields shared with Calcola_totaliCB. They must be zeroed before
             ' each run or the += below adds onto the previous result.
             Ricevuto_euro = 0
@@ -80,6 +88,14 @@ Partial Friend Class MovimentiBadge_filtra
 
 
             If IsNt(DataGridSaldiCB.Rows.Count) Then Exit Sub
+
+            ' A date that cannot be read would leave its condition out of the query, so no
+            ' balance is shown instead.
+            If (IsNt(DataInizio.Text) = False And Not IsDate(DataInizio.Text)) Or (IsNt(DataFine.Text) = False And Not IsDate(DataFine.Text)) Then
+                s_euro.Text = ""
+                s_locale.Text = ""
+                Exit Sub
+            End If
 
             Ricevuto_euro = 0
             Pagato_euro = 0
