@@ -4,7 +4,7 @@ Partial Friend Class MovimentiBadge_filtra
 	Inherits System.Windows.Forms.Form
 
     Private Sub Calcola_totaliSaldi()
-        On Error Resume Next
+        On Error GoTo ErrSaldi
         s_euro.Text = FormatNumber(0, 2)
         s_locale.Text = FormatNumber(0, 2)
 
@@ -135,6 +135,12 @@ Partial Friend Class MovimentiBadge_filtra
         Saldo_locale = Ricevuto_locale - Pagato_locale
         s_euro.Text = FormatNumber(Saldo_euro, 2)
         s_locale.Text = FormatNumber(Saldo_locale, 2)
+        Exit Sub
+ErrSaldi:
+        If rrcd2.State <> ObjectStateEnum.adStateClosed Then rrcd2.Close()
+        s_euro.Text = ""
+        s_locale.Text = ""
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
     End Sub
     Private Sub Calcola_totaliBiB1()
         On Error Resume Next
