@@ -519,7 +519,7 @@ contin5:
             ' The amount is scaled to hundredths and truncated by Int. For example, 12.34 becomes
             ' 1234 and 12.345 also becomes 1234. The columns are multiplied by 100 on the server
             ' and compared to that integer.
-            SVal = Int((CDbl(Europrelievi.Text) + 0) * 100)
+            SVal = Int((CDec(Europrelievi.Text) + 0) * 100)
             If InStr(1, sr, "where") <> 0 Then
                 Dim appp = 1
             Else
