@@ -46,7 +46,7 @@ Partial Friend Class MovimentiBadge_filtra
 
         If Not IsNt(C_Sede) Then
             sql = sql & vbCrLf & "  and "
-            sql = sql & vbCrLf & "  ( idsedecompetenza = " & C_SedeCompetenza
+            sql = sql & vbCrLf & "  ( idsedecompetenza = " & C_Sede
             sql = sql & vbCrLf & " ) "
         End If
         If Not IsNt(C_SedeAmm) Then

@@ -16,7 +16,7 @@ Partial Friend Class MovimentiBadge_filtra
 
     Private Sub RidimensionaBadgeSaldi()
 
-        On Error Resume Next
+        On Error GoTo Errore
 
         sql = "SELECT "
         sql = sql & vbCrLf & "  P.badge, "
@@ -40,7 +40,7 @@ Partial Friend Class MovimentiBadge_filtra
         End If
         If IsNt(C_Sede) = False Then
             sql = sql & vbCrLf & "  and "
-            sql = sql & vbCrLf & "  ( idsedecompetenza = " & C_SedeCompetenza
+            sql = sql & vbCrLf & "  ( idsedecompetenza = " & C_Sede
             sql = sql & vbCrLf & " ) "
         End If
         If IsNt(C_SedeAmm) = False Then
@@ -188,6 +188,11 @@ Partial Friend Class MovimentiBadge_filtra
             DataGridSaldi.Rows(0).Selected = False
             DataGridSaldi.Rows(PosDgvS).Selected = True
         End If
+
+        Exit Sub
+Errore:
+        MsgBox(Err.Description)
+        Resume Next
 
     End Sub
 
@@ -462,8 +467,8 @@ Errore:
     Private Sub DataGridSaldiBiB_DoubleClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DataGridSaldiBiB.DoubleClick
         On Error Resume Next
         If IsNt(DataGridSaldiBiB.Rows.Count) = True Then Exit Sub
-        PosStartS = DataGridSaldiBiB.FirstDisplayedScrollingRowIndex
-        PosDgvS = DataGridSaldiBiB.CurrentRow.Index
+        PosStartBiB = DataGridSaldiBiB.FirstDisplayedScrollingRowIndex
+        PosDgvBiB = DataGridSaldiBiB.CurrentRow.Index
         ' Account and project are taken only when their cell is not empty. Otherwise the previous
         ' C_Conto or C_Progetto stays and is still used by the reloaded filters.
         If IsNt(DataGridSaldiBiB.Rows(DataGridSaldiBiB.CurrentRow.Index).Cells("IDConto").Value) = False Then
