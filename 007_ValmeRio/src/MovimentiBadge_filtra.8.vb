@@ -443,30 +443,10 @@ errore_tabella:
     On Error Resume Next
     PosStartCB = DataGridSaldiCB.FirstDisplayedScrollingRowIndex
     PosDgvCB = DataGridSaldiCB.CurrentRow.Index
-    ' P_Badge changes only when the row carries a badge. An empty badge cell keeps the badge
-    ' chosen before.
-    If Not IsNt(DataGridSaldiCB.Rows(DataGridSaldiCB.CurrentRow.Index).Cells("idconto").Value) Then
-      If Not IsNt(DataGridSaldiCB.Rows(DataGridSaldiCB.CurrentRow.Index).Cells("Badge").Value) Then
-        P_Badge = DataGridSaldiCB.Rows(DataGridSaldiCB.CurrentRow.Index).Cells("Badge").Value
-      End If
-      C_Conto = DataGridSaldiCB.Rows(DataGridSaldiCB.CurrentRow.Index).Cells("idconto").Value
-
-      Call VisualizzaFiltri()
-      ' Variabile_passaggio must hold the account before Conto_Collegato reads it for the linked
-      ' account.
-      Variabile_passaggio = C_Conto
-
-      Variabile_passaggio1 = Conto_Collegato(Variabile_passaggio)
-      ' When IdContoLeggi returns True, the account and its linked account may not be opened. The
-      ' handler stops after the warning, and the filters already set stay in place.
-      If IdContoLeggi(Variabile_passaggio, Variabile_passaggio1) Then
-        MsgBox(S_WarnNonConsentito)
-        Exit Sub
-      End If
-    End If
     If Not IsNt(DataGridSaldiCB.Rows.Count) Then
       If Not IsNt(DataGridSaldiCB.Rows(DataGridSaldiCB.CurrentRow.Index).Cells("idconto").Value) Then
-        ' When Check1 is ticked, this block leaves P_Badge as it is.
+        ' When Check1 is ticked, this block leaves P_Badge as it is. Otherwise P_Badge changes only
+        ' when the row carries a badge; an empty badge cell keeps the badge chosen before.
         If Check1.CheckState <> CheckState.Checked Then
           If Not IsNt(DataGridSaldiCB.Rows(DataGridSaldiCB.CurrentRow.Index).Cells("Badge").Value) Then
             P_Badge = DataGridSaldiCB.Rows(DataGridSaldiCB.CurrentRow.Index).Cells("Badge").Value
