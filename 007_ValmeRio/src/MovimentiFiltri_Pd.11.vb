@@ -249,6 +249,8 @@ Partial Class MovimentiFiltri_Pd
 
         sqlLocale = sqlLocale + vbNewLine + " 0 as Tasso,"
 
+        sqlLocale = sqlLocale + vbNewLine + "  '' as Progetto, "
+
         If CheckBox2.CheckState = CheckState.Checked Then
             sqlLocale = sqlLocale + vbNewLine + " ' ' as IsoValuta, "
             sqlLocale = sqlLocale + vbNewLine + " Sum(P.DareRendiconto)  AS DareRendiconto, "
@@ -262,16 +264,16 @@ Partial Class MovimentiFiltri_Pd
         End If
 
 
+        sqlLocale = sqlLocale + vbNewLine + " '' as Competenza,"
+        sqlLocale = sqlLocale + vbNewLine + " '' as Amm,"
+
         sqlLocale = sqlLocale + vbNewLine + " CAST( 0  AS BIT) as Definito, "
+        sqlLocale = sqlLocale + vbNewLine + " '' as DataFattura,"
         sqlLocale = sqlLocale + vbNewLine + " '' as tipoiva, "
         sqlLocale = sqlLocale + vbNewLine + " 0 as seziva, "
 
         sqlLocale = sqlLocale + vbNewLine + " '' as NumeroFatturaAcquisto,"
-        sqlLocale = sqlLocale + vbNewLine + " '' as DataFattura,"
-
-        sqlLocale = sqlLocale + vbNewLine + "  '' as Progetto, "
-        sqlLocale = sqlLocale + vbNewLine + " '' as Competenza,"
-        sqlLocale = sqlLocale + vbNewLine + " '' as Amm,"
+        sqlLocale = sqlLocale + vbNewLine + " '' as NrPr,"
         sqlLocale = sqlLocale + vbNewLine + " 0 as idprogettorendiconto,"
 
         sqlLocale = sqlLocale + vbNewLine + " 0 as IdSede, "
@@ -279,7 +281,12 @@ Partial Class MovimentiFiltri_Pd
         sqlLocale = sqlLocale + vbNewLine + " 0 as IdSedeAmm, "
         sqlLocale = sqlLocale + vbNewLine + " 0 as IdGruppo, "
         sqlLocale = sqlLocale + vbNewLine + " 0 as IdConto, "
-        sqlLocale = sqlLocale + vbNewLine + " 0 as IdValuta "
+        sqlLocale = sqlLocale + vbNewLine + " 0 as IdValuta, "
+        sqlLocale = sqlLocale + vbNewLine + " 0 as IdContatto "
+        If CheckPdC.CheckState = CheckState.Checked Then
+            sqlLocale = sqlLocale + vbNewLine + ",'' as BudgetItem "
+            sqlLocale = sqlLocale + vbNewLine + ",'' as nomeconto"
+        End If
 
         sqlLocale = sqlLocale + vbNewLine + " FROM "
         sqlLocale = sqlLocale + vbNewLine + " " & NomeContabilità & " AS P "
