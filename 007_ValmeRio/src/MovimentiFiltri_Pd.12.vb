@@ -117,6 +117,9 @@ Partial Class MovimentiFiltri_Pd
                 sql = (sql & vbCrLf & " LEFT JOIN Gruppicoge AS G ON P.IdGruppo = G.idGruppo ")
             End If
         Else
+            If CheckPdC.CheckState = 1 Then
+                sql = (sql & vbCrLf & " LEFT JOIN conti AS C ON P.Idconto = C.idconto ")
+            End If
             If CheckCDir.CheckState = 1 Or CheckInDir.CheckState = 1 Or CheckOH.CheckState = 1 Then
                 sql = (sql & vbCrLf & " LEFT JOIN Gruppicoge AS G ON P.IdGruppo = G.idGruppo ")
             Else
@@ -462,7 +465,7 @@ Partial Class MovimentiFiltri_Pd
         End If
 
         'impostato il formato della data
-        For i = 2 To 3
+        For i = 1 To 2
             DataGrid1.Columns(i).DefaultCellStyle.Format = "d"
         Next
         On Error Resume Next

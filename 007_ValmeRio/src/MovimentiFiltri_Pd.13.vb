@@ -356,7 +356,7 @@ Partial Friend Class MovimentiFiltri_Pd
         For i = 30 To DataGrid1.Columns.Count - 1
             DataGrid1.Columns(i).Visible = False
         Next
-        For i = 2 To 3
+        For i = 1 To 2
             DataGrid1.Columns(i).DefaultCellStyle.Format = "d"
         Next
         ' From here on, errors are ignored. A missing dataFattura column or a stale scroll or
