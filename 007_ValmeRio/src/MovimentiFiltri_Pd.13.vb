@@ -15,6 +15,7 @@ Partial Friend Class MovimentiFiltri_Pd
         DataGrid2.Visible = False
         DataGrid3.Visible = False
         DataGrid1.Visible = False
+        DataGridAICS.Visible = False
         DataGridAC.Visible = False
 
         Elenco = New DataTable
@@ -420,12 +421,12 @@ Partial Friend Class MovimentiFiltri_Pd
         Calcola_totali()
 
         Exit Sub
-' The handler shows the error, saves the failing query text, and resumes at the next statement, so
-' the later steps still run.
+' The handler shows the error, saves the failing query text, and leaves the procedure, so the
+' later steps do not run.
 L1:
         MsgBox(Err.Description)
         SalvaInTxtComando(sql)
-        Resume Next
+        Exit Sub
     End Sub
 
     ''' <summary>
@@ -528,8 +529,9 @@ L1:
                 ' Only the first row is read. Field i holds the account id for grid column 2 + i,
                 ' e.g. i = 1 labels column 3 (Col1Balance). Field 0 is skipped.
                 For i = 1 To FunzioniXlsBudget.NCol
-                    Valore = .Fields(i).Value
                     NI = NI + 1
+                    If IsDBNull(.Fields(i).Value) Then Continue For
+                    Valore = .Fields(i).Value
                     DataGrid3.Columns(NI).HeaderText = CaricaValore("conti", "Contoreport +' ' +Nomeconto", "idconto", Valore)
 
 
@@ -548,8 +550,9 @@ L1:
                 Dim NI As Integer = 2
 
                 For i = 1 To FunzioniXlsBudget.NCol
-                    Valore = .Fields(i).Value
                     NI = NI + 1
+                    If IsDBNull(.Fields(i).Value) Then Continue For
+                    Valore = .Fields(i).Value
                     ' Appends the currency description after the account label set in the previous
                     ' loop, so the CP table must be read first.
                     DataGrid3.Columns(NI).HeaderText = DataGrid3.Columns(NI).HeaderText & " " & CaricaValore("valute", "descrizione", "id", Valore)

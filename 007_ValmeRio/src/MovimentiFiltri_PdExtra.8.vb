@@ -418,9 +418,10 @@ L1:
             DareRendiconto = 0
             j = 2
             For i = 1 To FunzioniXlsBudget.NCol
-                DareRendiconto = RR.Fields(i).Value
                 ' Grid column j is i + 2, so field 1 titles column 3, which is Col1Balance.
                 j = j + 1
+                If IsDBNull(RR.Fields(i).Value) Then Continue For
+                DareRendiconto = RR.Fields(i).Value
                 DataGrid3.Columns(j).HeaderText = CaricaValore("conti", "Contoreport +' ' +Nomeconto", "idconto", DareRendiconto)
             Next
         End If
@@ -438,8 +439,9 @@ L1:
             DareRendiconto = 0
             j = 2
             For i = 1 To FunzioniXlsBudget.NCol
-                DareRendiconto = RR.Fields(i).Value
                 j = j + 1
+                If IsDBNull(RR.Fields(i).Value) Then Continue For
+                DareRendiconto = RR.Fields(i).Value
                 DataGrid3.Columns(j).HeaderText = DataGrid3.Columns(j).HeaderText & " " & CaricaValore("valute", "descrizione", "id", DareRendiconto)
             Next
         End If
