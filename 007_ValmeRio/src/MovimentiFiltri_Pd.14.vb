@@ -205,7 +205,7 @@ Partial Class MovimentiFiltri_Pd
             DataGrid2.Columns(18).Width = 180
         End If
 
-        If Check11.CheckState = CheckState.Checked Then
+        If Check11.CheckState = CheckState.Checked Or IsNt(C_SedeComp) = False Then
             DataGrid2.Columns(19).Visible = True
             DataGrid2.Columns(19).Width = 120
         End If
