@@ -333,7 +333,11 @@ Partial Friend Class MovimentiFiltri_Pd
                 selectr = selectr & vbCrLf & " C.contoreport"
                 selectr = selectr & vbCrLf & ", C.nomeconto"
                 selectr = selectr & vbCrLf & ", P.IdConto "
-                selectr = selectr & vbCrLf & ", P.badge  "
+                If CheckBox1.CheckState <> System.Windows.Forms.CheckState.Checked Then
+                    selectr = selectr & vbCrLf & ", P.badge  "
+                Else
+                    selectr = selectr & vbCrLf & ", C1.Nomesocietà  "
+                End If
             End If
         End If
         If Check17.CheckState = System.Windows.Forms.CheckState.Checked Or
