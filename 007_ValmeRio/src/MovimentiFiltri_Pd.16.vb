@@ -458,6 +458,7 @@ L0:
         Me.ValutaEc.Text = Me.DCValute.Text
         ' The site text joins the competence, administrative and generic site names with spaces,
         ' in that order, using only those whose id is set.
+        Me.SedeEc.Text = ""
         If Not IsNothing.IsNt(C_SedeComp) Then Me.SedeEc.Text = Me.DCSedeComp.Text
         If Not IsNothing.IsNt(C_SedeAmm) Then Me.SedeEc.Text = Me.SedeEc.Text & " " & Me.DCSedeAmm.Text
         If Not IsNothing.IsNt(C_Sede) Then Me.SedeEc.Text = Me.SedeEc.Text & " " & Me.DCSede.Text
