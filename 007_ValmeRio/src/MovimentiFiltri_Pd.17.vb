@@ -2,9 +2,9 @@ Partial Friend Class MovimentiFiltri_Pd
     Inherits System.Windows.Forms.Form
 
     Private Sub Command24_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Command24.Click
-        ' Any runtime error moves on to the next statement, so a failed step does not stop the
-        ' export.
-        On Error Resume Next
+        ' Any runtime error stops the export and is reported, so no workbook is saved after a
+        ' failed step.
+        On Error GoTo ErroreExport
         Conto.Text = DataConti.Text
         DataInizio1.Text = DataInizio.Text
         DataFine1.Text = DataFine.Text
@@ -107,6 +107,9 @@ Partial Friend Class MovimentiFiltri_Pd
         End If
 
         SalvaXls(MioLIbroG)
+        Exit Sub
+ErroreExport:
+        MsgBox("Export stopped: " & Err.Description)
     End Sub
 
     ''' <summary>
