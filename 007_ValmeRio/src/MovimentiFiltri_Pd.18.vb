@@ -601,7 +601,7 @@ Partial Friend Class MovimentiFiltri_Pd
         If Check10.CheckState = CheckState.Checked Then
             ' From here on, each key gets a leading comma only if something has already been
             ' written after ORDER BY.
-            If Len(VariabiliComuni.sql) > Dove Then VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & ", TitoloBreve " Else VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & " TitoloBreve "
+            If Len(VariabiliComuni.sql) > Dove Then VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & ", Progetto " Else VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & " Progetto "
         Else
         End If
 
