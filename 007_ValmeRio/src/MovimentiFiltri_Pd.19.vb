@@ -7,6 +7,7 @@ Partial Friend Class MovimentiFiltri_Pd
     ''' </summary>
     Private Sub DataCombocee_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DataComboCee.SelectionChangeCommitted
         If DataComboCee.SelectedValue Is Nothing Then Exit Sub
+        Dim gruppoPrecedente As Object = C_GruppoCee
         C_GruppoCee = DataComboCee.SelectedValue
         ' This text is only a placeholder. When the lookup finds a row it is replaced with the
         ' code-plus-caption form; otherwise it stays.
@@ -26,6 +27,8 @@ Partial Friend Class MovimentiFiltri_Pd
             On Error Resume Next
 
             rsGruppo.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+            ' If the lookup cannot run, the previous group stays selected so id, code and ledger match.
+            If Err.Number <> 0 Then C_GruppoCee = gruppoPrecedente
 
             ' Only the first row is read. With no match, C_idCodice and C_Mastro keep the values
             ' of the previous group.
