@@ -72,9 +72,13 @@ Partial Friend Class MovimentiFiltri_Pd
         sql += vbCrLf & " LEFT JOIN ElencoSedi AS EE ON P.IdSedecompetenza = EE.IdSede "
         sql += vbCrLf & " LEFT JOIN ElencoSedi AS EEE ON P.IdSedeamm = EEE.IdSede "
         sql += vbCrLf & " LEFT JOIN conti AS C ON P.Idconto = C.idconto "
-        ' Inner join, so movements whose account has no AreaBilOng row are dropped. An account
-        ' listed in several areas returns one row per area.
-        sql += vbCrLf & " INNER JOIN AreaBilOng ON C.IdConto = AreaBilOng.IdConto "
+        ' Inner join, so movements whose account has no AreaBilOng row are dropped. With no area
+        ' selected each account is joined once, even when it is listed in several areas.
+        If IsNt(C_Area) Then
+            sql += vbCrLf & " INNER JOIN (SELECT DISTINCT IdConto FROM AreaBilOng) AS AreaBilOng ON C.IdConto = AreaBilOng.IdConto "
+        Else
+            sql += vbCrLf & " INNER JOIN AreaBilOng ON C.IdConto = AreaBilOng.IdConto "
+        End If
         sql += vbCrLf & " LEFT JOIN contatti CC ON P.Idcontatto = CC.idcontatto "
         If CheckBox1.CheckState = CheckState.Checked Then
 
@@ -86,7 +90,7 @@ Partial Friend Class MovimentiFiltri_Pd
         sql += F_Filtra()
         sql += F_FiltraDate()
 
-        ' Temp collects the account-class conditions and is appended after the area condition.
+        ' Temp collects the account-class conditions and is appended before the area condition.
         Dim Temp$ = ""
         ' Check15 takes precedence: when it is checked, Check17 is not read and classes come from
         ' C.IDMastro. CheckP selects classes 2 to 3 and CheckE selects 1 or 4.
@@ -105,7 +109,7 @@ ToBeDef:
 
             End If
             If CheckE.CheckState = CheckState.Checked And Check15.CheckState = CheckState.Checked Then
-                If InStr(1, sql, "where", CompareMethod.Binary) <> 0 Then
+                If InStr(1, sql & Temp$, "where", CompareMethod.Binary) <> 0 Then
                 Else
                     Temp$ += vbCrLf + " where "
                     GoTo ToBeDef3
@@ -128,7 +132,7 @@ ToBeDef2:
                 Temp += " (G.idmacro between 2 and 3 )"
             End If
             If CheckE.CheckState = CheckState.Checked And Check17.CheckState = CheckState.Checked Then
-                If InStr(1, sql, "where", CompareMethod.Binary) <> 0 Then
+                If InStr(1, sql & Temp$, "where", CompareMethod.Binary) <> 0 Then
                 Else
                     Temp$ += vbCrLf + " where "
                     GoTo ToBeDef4
@@ -140,12 +144,15 @@ ToBeDef4:
         End If
 
 
+        sql += vbCrLf & Temp
         ' Area filter on the account's AreaBilOng row. C_Area goes into the SQL text as a number.
         If Not IsNt(C_Area) Then
-
-            sql += vbCrLf & "AND ( AreaBilOng.IdAreaBil = " & C_Area & ") "
+            If InStr(1, sql, "where", CompareMethod.Binary) <> 0 Then
+                sql += vbCrLf & "AND ( AreaBilOng.IdAreaBil = " & C_Area & ") "
+            Else
+                sql += vbCrLf & " where ( AreaBilOng.IdAreaBil = " & C_Area & ") "
+            End If
         End If
-        sql += vbCrLf & Temp
 
         ' Check2 puts the transaction date ahead of the report date. NumeroTransazione always
         ' breaks ties.
@@ -181,7 +188,7 @@ ToBeDef4:
         DataGridAICS.DataSource = Bs
         Cs_close(cs1, cmdMyTr)
         DataGridAICS.RowTemplate.Height = 19
-        ' Every column starts light yellow. The green ones are 2, 5, 8 to 11, 27, 30 and 31, which
+        ' Every column starts light yellow. The green ones are 2, 5, 8 to 11, 26, 29 and 30, which
         ' are the columns left editable further down plus column 5.
         With DataGridAICS
             For i = 0 To DataGridAICS.ColumnCount - 1
@@ -196,10 +203,10 @@ ToBeDef4:
             For i = 8 To 11
                 .Columns(i).DefaultCellStyle.BackColor = Color.LightGreen
             Next
-            For i = 27 To 27
+            For i = 26 To 26
                 .Columns(i).DefaultCellStyle.BackColor = Color.LightGreen
             Next
-            For i = 30 To 31
+            For i = 29 To 30
                 .Columns(i).DefaultCellStyle.BackColor = Color.LightGreen
             Next
 
@@ -234,12 +241,11 @@ ToBeDef4:
                 DataGridAICS.Columns(23).HeaderText = "Comp"
                 DataGridAICS.Columns(24).HeaderText = "Field"
                 DataGridAICS.Columns(25).HeaderText = "Locked"
-                DataGridAICS.Columns(26).HeaderText = "Diverted"
+                DataGridAICS.Columns(26).HeaderText = "Doc Date"
 
-                DataGridAICS.Columns(27).HeaderText = "Doc Date"
-                DataGridAICS.Columns(28).HeaderText = "VAT Kind"
-                DataGridAICS.Columns(29).HeaderText = "Vat Jour."
-                DataGridAICS.Columns(30).HeaderText = "Doc. Nr."
+                DataGridAICS.Columns(27).HeaderText = "VAT Kind"
+                DataGridAICS.Columns(28).HeaderText = "Vat Jour."
+                DataGridAICS.Columns(29).HeaderText = "Doc. Nr."
 
             Case Else
                 DataGridAICS.Columns(1).HeaderText = "Data"
@@ -267,10 +273,10 @@ ToBeDef4:
                 DataGridAICS.Columns(23).HeaderText = "Comp"
                 DataGridAICS.Columns(24).HeaderText = "Amm"
                 DataGridAICS.Columns(25).HeaderText = "Bloccato"
-                DataGridAICS.Columns(27).HeaderText = "Data Fattura"
-                DataGridAICS.Columns(28).HeaderText = "Tipo Iva"
-                DataGridAICS.Columns(29).HeaderText = "Sez Iva"
-                DataGridAICS.Columns(30).HeaderText = "N. Fatt."
+                DataGridAICS.Columns(26).HeaderText = "Data Fattura"
+                DataGridAICS.Columns(27).HeaderText = "Tipo Iva"
+                DataGridAICS.Columns(28).HeaderText = "Sez Iva"
+                DataGridAICS.Columns(29).HeaderText = "N. Fatt."
         End Select
 
         On Error Resume Next
@@ -289,24 +295,24 @@ ToBeDef4:
             For i = 8 To 11
                 .Columns(i).ReadOnly = False
             Next
-            For i = 12 To 26
+            For i = 12 To 25
                 .Columns(i).ReadOnly = True
             Next
 
-            For i = 27 To 27
+            For i = 26 To 26
                 .Columns(i).ReadOnly = False
             Next
-            For i = 28 To 29
+            For i = 27 To 28
                 .Columns(i).ReadOnly = True
             Next
 
-            For i = 30 To 31
+            For i = 29 To 30
                 .Columns(i).ReadOnly = False
             Next
 
-            ' Columns from 32 onward hold the Id fields. They stay in the data but are hidden and
+            ' Columns from 31 onward hold the Id fields. They stay in the data but are hidden and
             ' locked.
-            For i = 32 To .ColumnCount - 1
+            For i = 31 To .ColumnCount - 1
                 .Columns(i).ReadOnly = True
                 .Columns(i).Visible = False
             Next
@@ -341,7 +347,7 @@ ToBeDef4:
             DataGridAICS.Columns(28).Width = 55
             DataGridAICS.Columns(29).Width = 65
             DataGridAICS.Columns(30).Width = 90
-            For i = 2 To 3
+            For i = 1 To 2
                 DataGridAICS.Columns(i).DefaultCellStyle.Format = "d"
             Next
             On Error Resume Next
