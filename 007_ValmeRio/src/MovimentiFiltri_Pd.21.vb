@@ -277,14 +277,15 @@ Partial Friend Class MovimentiFiltri_Pd
                 MsgBox(S_NonAutorizzato)
                 Exit Sub
             End If
-            ' From here until the deletion call, a failing step is skipped instead of stopping the
-            ' branch.
+            ' A failing badge lookup is skipped. From the transaction checks until the deletion
+            ' call, a failing step ends the branch without deleting.
             On Error Resume Next
             'Controllo periodi contabili
             If IsNt(C_Fornitore) = False Then
                 C_Badge = CaricaValore("contatti", "badge", "idcontatto", C_Fornitore)
             End If
 
+            On Error GoTo L1
             ' The whole transaction is identified by numerotransazione together with idsede, not
             ' by the single row.
             Dim IdTrans As Double = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("numerotransazione").Value
@@ -310,9 +311,12 @@ Partial Friend Class MovimentiFiltri_Pd
                         IdSede = 0
                         Exit Sub
                     End If
+                    ' A null date or project is skipped and left empty; ControllaDate judges it.
+                    On Error Resume Next
                     K_datatransazione = rrcd0.Fields("dataTransazione").Value
                     K_DataReport = rrcd0.Fields("DataReport").Value
                     K_progetto = rrcd0.Fields("idprogettorendiconto").Value
+                    On Error GoTo L1
                     ' ControllaDate must accept the transaction date, report date, project and
                     ' site before the delete can go ahead.
                     If Not ControllaDate(K_datatransazione, K_DataReport, K_progetto, IdSede) Then
@@ -815,6 +819,11 @@ L0:
         ' Resume Next continues with the statement after the one that failed. A failed step
         ' therefore never ends the handler by itself.
         Resume Next
+L1:
+        ' A failed check before a deletion ends the handler without deleting.
+        MsgBox(Err.Description, vbCritical)
+        If rrcd0.State = ADODB.ObjectStateEnum.adStateOpen Then rrcd0.Close()
+        Exit Sub
 
     End Sub
 

@@ -302,12 +302,14 @@ Partial Friend Class MovimentiFiltri_Pd
 				Exit Sub
 			End If
 
-			' Lookups and the check query run without trapping, so a failed read leaves the
-			' previous values in place.
+			' A failing badge lookup is skipped. From the transaction checks until the deletion
+			' call, a failing step ends the branch without deleting.
 			On Error Resume Next
 			If IsNt(C_Fornitore) = False Then
 				C_Badge = CaricaValore("contatti", "badge", "idcontatto", C_Fornitore)
 			End If
+
+			On Error GoTo L1
 
 			NumTr = DataGridAICS.Rows(DataGridAICS.CurrentRow.Index).Cells("numerotransazione").Value
 			NumSede = DataGridAICS.Rows(DataGridAICS.CurrentRow.Index).Cells("idsede").Value
@@ -337,9 +339,12 @@ Partial Friend Class MovimentiFiltri_Pd
 						Exit Sub
 					End If
 
+					' A null date or project is skipped and left empty; ControllaDate judges it.
+					On Error Resume Next
 					DataTra = rrcd0.Fields("dataTransazione").Value
 					DataRep = rrcd0.Fields("DataReport").Value
 					P_Progetto = rrcd0.Fields("idprogettorendiconto").Value
+					On Error GoTo L1
 
 					If ControllaDate(DataTra, DataRep, P_Progetto, NumSede) = False Then
 						MsgBox(S_WrongDate(), vbCritical)
@@ -364,8 +369,8 @@ Partial Friend Class MovimentiFiltri_Pd
 						Exit Sub
 				End Select
 
-				' Error trapping returns to the handler before the deletion, replacing the Resume
-				' Next used for the lookups.
+				' Error trapping returns to the handler before the deletion, replacing L1 used for
+				' the checks.
 				On Error GoTo err_DataGridAICS_KeyUp
 
 				CancellaPn(NumTr, NumSede)
@@ -981,6 +986,10 @@ Partial Friend Class MovimentiFiltri_Pd
 ' is why each branch checks its own inputs.
 err_DataGridAICS_KeyUp:
 		Resume Next
+L1:
+		' A failed check before a deletion ends the handler without deleting.
+		MsgBox(Err.Description, vbCritical)
+		If rrcd0.State = ADODB.ObjectStateEnum.adStateOpen Then rrcd0.Close()
 	End Sub
 
 #End Region
