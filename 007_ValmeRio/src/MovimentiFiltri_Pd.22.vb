@@ -21,6 +21,7 @@ Partial Friend Class MovimentiFiltri_Pd
         ElseIf c_Col = "Badge" Then
             DataGrid1.BeginEdit(True)
         ElseIf LCase(c_Col) = "spunta" Then
+            If e.RowIndex < 0 Then Exit Sub
             ' When any error filter is ticked, a click on the check column changes nothing: no
             ' database write and no resize.
             If CheckErrT.CheckState = CheckState.Checked Or
@@ -45,7 +46,12 @@ Partial Friend Class MovimentiFiltri_Pd
             PosDgv1 = DataGrid1.CurrentRow.Index
             sql = "update " & NomeContabilità & " set Spunta= " & Sino
             sql = sql & vbCrLf & " where  idtransazione=" & DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("idtransazione").Value
+            Err.Clear()
             cn.Execute(sql)
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description, MsgBoxStyle.Exclamation)
+                Exit Sub
+            End If
 
             On Error Resume Next
             If CheckBox5.CheckState = CheckState.Checked Or

@@ -48,6 +48,7 @@ Partial Friend Class MovimentiFiltri_Pd
     If LCase(NomeCampo) <> "spunta" Then
       Exit Sub
     End If
+    If e.RowIndex < 0 Then Exit Sub
 
 
     Dim check As Integer

@@ -374,6 +374,7 @@ errore:
         ElseIf c_Col = "Badge" Then
             DataGrid1.BeginEdit(True)
         ElseIf LCase(c_Col) = "spunta" Then
+            If e.RowIndex < 0 Then Exit Sub
             ' When any error filter is ticked, a click on the check column changes nothing: no
             ' database write and no resize.
             ' Sino is the value written to the Spunta column for the clicked row's transaction.
@@ -384,7 +385,12 @@ errore:
             PosDgv1 = DataGrid1.CurrentRow.Index
             sql = "update " & NomeContabilità & " set Spunta= " & Sino
             sql = sql & vbCrLf & " where  idtransazione=" & DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("idtransazione").Value
+            Err.Clear()
             cn.Execute(sql)
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description, MsgBoxStyle.Exclamation)
+                Exit Sub
+            End If
 
             On Error Resume Next
             If CheckBox5.CheckState = CheckState.Checked Or
