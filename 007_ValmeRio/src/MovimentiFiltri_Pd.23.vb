@@ -46,9 +46,9 @@ Partial Friend Class MovimentiFiltri_Pd
         End If
 
         Dim ValoreNumerico As Double
-        ' Numeric text is round-tripped through Double for every field, so a reference typed as
-        ' "0042" is stored as "42".
-        If IsNumeric(value) Then
+        ' Numeric text is round-tripped through Double only for Quantita; other fields keep the
+        ' text as typed, so a reference typed as "0042" is stored as "0042".
+        If IsNumeric(value) AndAlso Nome_Campo = "Quantita" Then
             ValoreNumerico = value
             value = ValoreNumerico
         End If
@@ -205,11 +205,11 @@ Partial Friend Class MovimentiFiltri_Pd
                 Exit Sub
             End If
 
-            Dim datareport As String = DataGrid1.Rows(PosDgv1).Cells("dataReport").Value
-            Dim datatransazione As String = DataGrid1.Rows(PosDgv1).Cells("datatransazione").Value
+            Dim datareport As String = Convert.ToString(DataGrid1.Rows(PosDgv1).Cells("dataReport").Value)
+            Dim datatransazione As String = Convert.ToString(DataGrid1.Rows(PosDgv1).Cells("datatransazione").Value)
 
-            Dim IdSedeCompetenza As Double = DataGrid1.Rows(PosDgv1).Cells("IdSedeCompetenza").Value
-            Dim IdProgettoRendiconto As Double = DataGrid1.Rows(PosDgv1).Cells("IdProgettoRendiconto").Value
+            Dim IdSedeCompetenza As Double = If(IsDBNull(DataGrid1.Rows(PosDgv1).Cells("IdSedeCompetenza").Value), 0, DataGrid1.Rows(PosDgv1).Cells("IdSedeCompetenza").Value)
+            Dim IdProgettoRendiconto As Double = If(IsDBNull(DataGrid1.Rows(PosDgv1).Cells("IdProgettoRendiconto").Value), 0, DataGrid1.Rows(PosDgv1).Cells("IdProgettoRendiconto").Value)
 
             ' A report date is accepted only when the row has a transaction date, a site of
             ' competence and a project. Otherwise the previous value is put back without a
@@ -294,9 +294,9 @@ Partial Friend Class MovimentiFiltri_Pd
         End If
 
 
-        ' From here on, errors are skipped rather than raised, so a failed write to Description,
-        ' Ref_Nr, the invoice number, NrRes or a badge leaves the cell showing the new text while
-        ' the cleanup below still runs.
+        ' From here on, errors are skipped rather than raised. A failed write to Description,
+        ' Ref_Nr, the invoice number or NrRes is reported and the cell gets its previous value
+        ' back before the cleanup below runs.
         On Error Resume Next
 
         If Nome_Campo = "Description" Then
@@ -374,6 +374,13 @@ Partial Friend Class MovimentiFiltri_Pd
             End With
         End If
 
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description, MsgBoxStyle.Critical)
+            DataGrid1.Rows(PosDgv1).Cells(Col_Index).Value = SalvaValore
+            If rrcd1.State <> ObjectStateEnum.adStateClosed Then rrcd1.Close()
+            Err.Clear()
+        End If
+
         PosStart1 = DataGrid1.FirstDisplayedScrollingRowIndex
         PosDgv1 = 0
         PosDgv1 = DataGrid1.CurrentRow.Index
@@ -435,7 +442,7 @@ VediBadge:
 
                     DataGrid1.Rows(PosDgv1).Cells(Nome_Campo).Value = SalvaValore
                     SalvaValore = ""
-                    rrcd1.Close()
+                    If rrcd1.State <> ObjectStateEnum.adStateClosed Then rrcd1.Close()
 
                 End If
 

@@ -318,8 +318,8 @@ Partial Class MovimentiFiltri_Pd
             Sede_Passaggio = 0
         End If
 
-        ' From here on, any runtime error moves on to the next statement. The remaining writes and
-        ' the final state reset still run.
+        ' From here on, any runtime error moves on to the next statement. A failed write is
+        ' reported and the cell gets its previous value back before the final state reset.
         On Error Resume Next
 
 
@@ -382,6 +382,12 @@ Partial Class MovimentiFiltri_Pd
             rrcd1.Update()
             rrcd1.Close()
             Fd1 = Nothing
+        End If
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description, MsgBoxStyle.Critical)
+            DataGridAICS.Rows(PosDgvAICS).Cells(Mcolumn).Value = SalvaValore
+            If rrcd1.State <> ObjectStateEnum.adStateClosed Then rrcd1.Close()
+            Err.Clear()
         End If
         PosStartAICS = DataGridAICS.FirstDisplayedScrollingRowIndex
         PosDgvAICS = 0
