@@ -440,14 +440,15 @@ Errore:
                 If IsNt(DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("SezIva").Value) Then
 
                     ' Errore is cleared before the call so a value left from an earlier run does
-                    ' not end the handler. If Correggi_Contabilità sets it, the form stays visible
-                    ' and Ripeti is reset.
+                    ' not end the handler. If Correggi_Contabilità sets it or fails with an error,
+                    ' the form stays visible and Ripeti is reset.
                     Errore = False
+                    Err.Clear()
 
                     Ripeti = True
                     Correggi_Contabilità()
 
-                    If Errore = True Then
+                    If Errore = True Or Err.Number <> 0 Then
                         Ripeti = False
                         Exit Sub
                     Else

@@ -62,8 +62,13 @@ Partial Friend Class MovimentiFiltri_Pd
     sql = "update " + NomeContabilità + " set Spunta= " & check
 
     'condizione
+    Err.Clear()
     sql = sql & vbCrLf & " where  idtransazione=" & DataGridAICS.Rows(DataGridAICS.CurrentRow.Index).Cells("idtransazione").Value
     cn.Execute(sql)
+    If Err.Number <> 0 Then
+      MsgBox(Err.Description)
+      Exit Sub
+    End If
 
     On Error Resume Next
 
@@ -105,10 +110,11 @@ Partial Friend Class MovimentiFiltri_Pd
 
       ' Reset first so that only this correction's outcome is read below.
       Errore = False
+      Err.Clear()
 
       Correggi_Contabilità()
 
-      If Errore = True Then
+      If Errore = True Or Err.Number <> 0 Then
         DataGridAICS.BeginEdit(True)
         Ripeti = False
         Exit Sub
