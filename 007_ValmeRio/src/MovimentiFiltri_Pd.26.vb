@@ -109,7 +109,7 @@ Partial Class MovimentiFiltri_Pd
                     ' When the change is declined, the grid goes back to the pre-edit badge.
                     DataGridAICS.Rows(PosDgvAICS).Cells(Lcolumn).Value = SalvaValore
                     SalvaValore = ""
-                    rrcd1.Close()
+                    If rrcd1.State = ObjectStateEnum.adStateOpen Then rrcd1.Close()
                 End If
                 Fd1.Close()
                 Fd1 = Nothing
@@ -131,11 +131,11 @@ Partial Class MovimentiFiltri_Pd
 
 
         ' Numeric text is passed through CDbl and CStr before it is stored, so "007" becomes "7".
-        ' This also applies to Ref_Nr and invoice numbers, so their leading zeros are dropped.
+        ' Ref_Nr and invoice numbers are kept as typed, so their leading zeros are preserved.
         If IsDBNull(DataGridAICS.Rows(PosDgvAICS).Cells(Lcolumn).Value) = False Then
             LaStr = DataGridAICS.Rows(PosDgvAICS).Cells(Lcolumn).Value
         End If
-        If IsNumeric(LaStr) Then
+        If IsNumeric(LaStr) And Lcolumn <> "Ref_Nr" And Lcolumn <> "NumeroFatturaAcquisto" Then
             Valore = CDbl(LaStr)
             LaStr = CStr(Valore)
         End If
@@ -253,11 +253,11 @@ Partial Class MovimentiFiltri_Pd
                 Exit Sub
             End If
 
-            Dim DataReport As String = DataGridAICS.Rows(PosDgvAICS).Cells("dataReport").Value
-            Dim DataRegistrazione As String = DataGridAICS.Rows(PosDgvAICS).Cells("datatransazione").Value
-            Dim SedeDare As Double = DataGridAICS.Rows(PosDgvAICS).Cells("IdSedeCompetenza").Value
+            Dim DataReport As Object = DataGridAICS.Rows(PosDgvAICS).Cells("dataReport").Value
+            Dim DataRegistrazione As Object = DataGridAICS.Rows(PosDgvAICS).Cells("datatransazione").Value
+            Dim SedeDare As Object = DataGridAICS.Rows(PosDgvAICS).Cells("IdSedeCompetenza").Value
 
-            Dim ProgettoRip As Double = DataGridAICS.Rows(PosDgvAICS).Cells("IdProgettoRendiconto").Value
+            Dim ProgettoRip As Object = DataGridAICS.Rows(PosDgvAICS).Cells("IdProgettoRendiconto").Value
             ' If the report date, registration date, site or project is missing, the old value is
             ' put back and no message is shown.
             If IsNothing.IsNt(DataReport) Or IsNothing.IsNt(DataRegistrazione) Or IsNothing.IsNt(SedeDare) Or IsNothing.IsNt(ProgettoRip) Then
