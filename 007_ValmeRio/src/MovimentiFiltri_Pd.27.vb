@@ -86,7 +86,7 @@ Partial Friend Class MovimentiFiltri_Pd
         Dim Ip As Integer = Len(sql)
 
         sql += vbCrLf & F_FiltraDate()
-        If InStr(Ip, sql, "where", CompareMethod.Binary) Then
+        If InStr(Ip, sql, "where", CompareMethod.Text) Then
             sql += vbCrLf & " and "
         Else
             sql += vbCrLf & " WHERE "
@@ -94,7 +94,7 @@ Partial Friend Class MovimentiFiltri_Pd
 
         sql += vbCrLf & " Pr.Id > 10000001 "
 
-        If InStr(Ip, sql, "where", CompareMethod.Binary) Then
+        If InStr(Ip, sql, "where", CompareMethod.Text) Then
             sql += vbCrLf & " and "
         Else
             sql += vbCrLf & " WHERE "
@@ -238,6 +238,7 @@ Partial Friend Class MovimentiFiltri_Pd
         DataGridAC.Rows(PosDgvAC).Selected = True
         Exit Sub
 L3:
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation)
         SalvaInTxtComando(sql)
         Resume Next
 
