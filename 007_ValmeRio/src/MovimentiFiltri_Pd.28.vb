@@ -42,7 +42,11 @@ Partial Class MovimentiFiltri_Pd
         End If
         sql += vbCrLf + " P.badge  As Badge,  "
         '
-        sql += vbCrLf + " C1.Nomesocietà As name,  "
+        If CheckBox1.CheckState = CheckState.Checked Or CheckPartners.CheckState = CheckState.Checked Then
+            sql += vbCrLf + " C1.Nomesocietà As name,  "
+        Else
+            sql += vbCrLf + " '' As name,  "
+        End If
         '
         sql += vbCrLf + " P.Description,"
         sql += vbCrLf + " P.Ref_Nr, "
@@ -124,7 +128,7 @@ Partial Class MovimentiFiltri_Pd
         sql += vbCrLf + " LEFT JOIN ElencoSedi AS EE ON P.IdSedecompetenza = EE.IdSede "
         sql += vbCrLf + " LEFT JOIN ElencoSedi AS EEE ON P.IdSedeamm = EEE.IdSede "
 
-        If Check15.CheckState = CheckState.Checked And CheckPdC.CheckState = CheckState.Checked Then
+        If CheckPdC.CheckState = CheckState.Checked Or CheckPartners.CheckState = CheckState.Checked Then
 
             sql += vbCrLf + " LEFT JOIN conti AS C ON P.Idconto = C.idconto "
             sql += vbCrLf + " LEFT JOIN Gruppicoge AS G ON P.IdGruppo = G.idGruppo "
@@ -280,8 +284,8 @@ Partial Class MovimentiFiltri_Pd
         ' Any language code other than EN gets the Italian headers.
         Select Case Id_LinguaClient
             Case "EN"
-                ' Headers follow the SELECT order one by one. Index 9, the C1 company name, gets
-                ' the same header as 8, and column 30 gets none, so it shows its field name.
+                ' Headers follow the SELECT order one by one. Index 9 is the C1 company name,
+                ' and column 30 gets none, so it shows its field name.
                 DataGrid1.Columns(0).HeaderText = "IDTransazione"
                 CC += 1
                 DataGrid1.Columns(CC).HeaderText = "Date"
@@ -300,7 +304,7 @@ Partial Class MovimentiFiltri_Pd
                 CC += 1
                 DataGrid1.Columns(CC).HeaderText = "Badge"
                 CC += 1
-                DataGrid1.Columns(CC).HeaderText = "Badge"
+                DataGrid1.Columns(CC).HeaderText = "Name"
                 CC += 1
                 DataGrid1.Columns(CC).HeaderText = "Description"
                 CC += 1
@@ -360,7 +364,7 @@ Partial Class MovimentiFiltri_Pd
                 CC += 1
                 DataGrid1.Columns(CC).HeaderText = "Badge"
                 CC += 1
-                DataGrid1.Columns(CC).HeaderText = "Badge"
+                DataGrid1.Columns(CC).HeaderText = "Nome"
                 CC += 1
                 DataGrid1.Columns(CC).HeaderText = "Descrizione"
                 CC += 1
@@ -530,7 +534,7 @@ L0:
         End If
         '
         '
-        For i = 2 To 3
+        For i = 1 To 2
             DataGrid1.Columns(i).DefaultCellStyle.Format = "d"
         Next i
         '
