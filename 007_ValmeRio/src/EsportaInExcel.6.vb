@@ -7,7 +7,7 @@ Partial Friend Class EsportaInExcel
         DCValute.Text = CaricaValore("valute", "descrizione", "id", C_Valuta)
         DataCombo1.Text = CaricaValore("progetti", "titolobreve", "id", C_Progetto)
         DcTipo1.Text = CaricaValore("TipoAnagrafica", "TipoAnagrafe", "IdTipoAnagrafica", C_tipo)
-        DataContatti.Text = CaricaValore("contatti", "NomeSocietà + ' ' + Badge", "idcontatto", C_Fornitore)
+        DataContatti.Text = CaricaValore("contatti", "coalesce(NomeSocietà + ' ' + Badge, NomeSocietà)", "idcontatto", C_Fornitore)
         If Option11.Checked Then
             sql = " ContoReport + ' ' + NomeConto  as nomeconto"
         Else
@@ -50,7 +50,7 @@ Partial Friend Class EsportaInExcel
         CaricaCB1(DataContatti, sql, "nomesocietà", "IdContatto")
 
 
-        DataContatti.Text = CaricaValore("contatti", "nomesocietà +' '+Badge", "idcontatto", C_Fornitore)
+        DataContatti.Text = CaricaValore("contatti", "coalesce(nomesocietà +' '+Badge, nomesocietà)", "idcontatto", C_Fornitore)
 
 
     End Sub

@@ -87,7 +87,7 @@ Partial Friend Class EsportaInExcel
     Private Sub DataContatti_Enter(eventSender As Object, eventArgs As EventArgs) Handles DataContatti.Enter
         CaricaIdFornitori()
         VisualizzaFiltri()
-        DataContatti.Text = CaricaValore("contatti", "NomeSocietà + ' ' + Badge", "idcontatto", C_Fornitore)
+        DataContatti.Text = CaricaValore("contatti", "coalesce(NomeSocietà + ' ' + Badge, NomeSocietà)", "idcontatto", C_Fornitore)
         If Not IsNt(C_Badge) And IsNt(C_Fornitore) Then
             DataContatti.Text = CaricaLikeValore("contatti", "NomeSocietà + ' ' + Badge", "badge", C_Badge)
         End If
@@ -170,7 +170,7 @@ acapo:
         If Not IsNt(C_Fornitore) Then
             C_Badge = CaricaValore("contatti", "badge", "idcontatto", C_Fornitore)
         End If
-        DataContatti.Text = CaricaValore("contatti", "NomeSocietà + ' ' + Badge", "idcontatto", C_Fornitore)
+        DataContatti.Text = CaricaValore("contatti", "coalesce(NomeSocietà + ' ' + Badge, NomeSocietà)", "idcontatto", C_Fornitore)
         ' With a badge but no id, the display text comes from a LIKE lookup on the badge.
         If Not IsNt(C_Badge) And IsNt(C_Fornitore) Then
             DataContatti.Text = CaricaLikeValore("contatti", "NomeSocietà + ' ' + Badge", "badge", C_Badge)

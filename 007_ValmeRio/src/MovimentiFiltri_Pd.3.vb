@@ -220,6 +220,10 @@ Partial Friend Class MovimentiFiltri_Pd
         On Error Resume Next
 
         Id_conto = 0
+        Id_SedeCompetenza = 0
+        Id_Progetto = 0
+        Id_Fornitore = 0
+        N_Badge = Nothing
 
         C_SedeCompetenza = 0
         Id_SedeAmm = 0
@@ -394,7 +398,7 @@ Partial Friend Class MovimentiFiltri_Pd
         CaricaCB1(DataContatti, sql, "nomesocietà", "IdContatto")
 
 
-        DataContatti.Text = CaricaValore("contatti", "nomesocietà +' '+Badge", "idcontatto", C_Fornitore)
+        DataContatti.Text = CaricaValore("contatti", "coalesce(nomesocietà +' '+Badge, nomesocietà)", "idcontatto", C_Fornitore)
 
         ' The badge lookup is used only when no supplier id was passed. A supplier id always wins
         ' over a badge.

@@ -360,7 +360,7 @@ Errore_Form_Load:
 		DCValute.Text = CaricaValore("valute", "descrizione", "id", C_Valuta)
 		DataCombo1.Text = CaricaValore("progetti", "titolobreve", "id", C_Progetto)
 		DcTipo1.Text = CaricaValore("TipoAnagrafica", "TipoAnagrafe", "IdTipoAnagrafica", C_tipo)
-		DataContatti.Text = CaricaValore("contatti", "NomeSocietà + ' ' + Badge", "idcontatto", C_Fornitore)
+		DataContatti.Text = CaricaValore("contatti", "coalesce(NomeSocietà + ' ' + Badge, NomeSocietà)", "idcontatto", C_Fornitore)
 		' The badge lookup runs only when no contact id is set. It then replaces the contact
 		' caption with a LIKE match on the badge.
 		If Not IsDBNull(C_Badge) And IsNt(C_Fornitore) Then

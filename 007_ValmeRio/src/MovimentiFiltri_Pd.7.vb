@@ -133,7 +133,7 @@ Partial Friend Class MovimentiFiltri_Pd
 		DataCombo1.Text = CaricaValore("progetti", "titolobreve", "id", C_Progetto)
 		DcTipo1.Text = CaricaValore("TipoAnagrafica", "TipoAnagrafe", "IdTipoAnagrafica", C_tipo)
 		
-		DataContatti.Text = CaricaValore("contatti", "NomeSocietà + ' ' +  Badge", "idcontatto", C_Fornitore)
+		DataContatti.Text = CaricaValore("contatti", "coalesce(NomeSocietà + ' ' +  Badge, NomeSocietà)", "idcontatto", C_Fornitore)
 		
 		' With no supplier id but a badge, the contact text is found by badge instead.
 		If Not IsNt(C_Badge) And IsNt(C_Fornitore) Then

@@ -15,6 +15,10 @@ Partial Friend Class MovimentiFiltri_PdExtra
         ' The shared filter ids are reset on close so the next opening of the form starts without
         ' filters; On Error Resume Next keeps a failed reset from stopping Back_Form.
         Id_conto = 0
+        Id_SedeCompetenza = 0
+        Id_Progetto = 0
+        Id_Fornitore = 0
+        N_Badge = Nothing
         C_SedeCompetenza = 0
         Id_SedeAmm = 0
         Id_Valuta = 0

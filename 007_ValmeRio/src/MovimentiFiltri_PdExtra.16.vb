@@ -218,7 +218,7 @@ Partial Friend Class MovimentiFiltri_PdExtra
         DCValute.Text = CaricaValore("valute", "descrizione", "id", C_Valuta)
         DataCombo1.Text = CaricaValore("progetti", "titolobreve", "id", C_Progetto)
         DcTipo1.Text = CaricaValore("TipoAnagrafica", "TipoAnagrafe", "IdTipoAnagrafica", C_tipo)
-        DataContatti.Text = CaricaValore("contatti", "NomeSocietà + ' ' + Badge", "idcontatto", C_Fornitore)
+        DataContatti.Text = CaricaValore("contatti", "coalesce(NomeSocietà + ' ' + Badge, NomeSocietà)", "idcontatto", C_Fornitore)
         If Not IsNt(C_Badge) And IsNt(C_Fornitore) Then
             DataContatti.Text = CaricaLikeValore("contatti", "NomeSocietà + ' ' + Badge", "badge", C_Badge)
         End If
