@@ -8,7 +8,7 @@ Partial Friend Class MovimentiFiltri_Pd
     ''' </summary>
     Private Sub CheckErrT_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckErrT.Click
         If CheckErrT.CheckState = System.Windows.Forms.CheckState.Checked Then
-            Me.Cursor = System.Windows.Forms.Cursors.Hand
+            Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
             Me.Enabled = False
             AzzeraCheckErr()
             RidimensionaErr()
