@@ -982,7 +982,8 @@ Partial Class MovimentiFiltri_Pd
 errori:
         MsgBox(Err.Description)
         SalvaInTxtComando(sql)
-        Resume Next
+        If rrcd0.State = ObjectStateEnum.adStateOpen Then rrcd0.Close()
+        Exit Sub
 
     End Sub
 End Class
