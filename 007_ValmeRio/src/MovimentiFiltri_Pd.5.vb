@@ -539,6 +539,10 @@ Errore_Form_Load:
 		
 		On Error Resume Next
 		LoadForm("Sm_Conti", True)
-		Me.Hide()
+		If Err.Number <> 0 Then
+			MsgBox(Err.Description)
+		Else
+			Me.Hide()
+		End If
 	End Sub
 End Class
