@@ -82,11 +82,12 @@ Partial Friend Class MovimentiFiltri_Pd
 
 
             ' When F_PdcOH yields no group, only the ContiForfait test is added.
+            Sql1 = Sql1 & vbCrLf & " ("
             If Not IsNt(PdcOH) Then
                 Sql1 = Sql1 & vbCrLf & " p.idGruppo = " & PdcOH
                 sql1 = sql1 & vbCrLf & " OR"
             End If
-            sql1 = sql1 & vbCrLf & " EXISTS (SELECT idConto From ContiForfait where IdConto = P.IdConto)"
+            sql1 = sql1 & vbCrLf & " EXISTS (SELECT idConto From ContiForfait where IdConto = P.IdConto))"
 
 
         End If
@@ -660,11 +661,11 @@ Partial Friend Class MovimentiFiltri_Pd
 
         End If
 
-        If Not IsNt(AvereRendiconto.Text) Then
+        If Not IsNt(AvereRendiconto.Text) And IsNumeric(AvereRendiconto.Text) Then
             Dim a As Double
             Dim s As String
 
-            ' Text that is not a number throws InvalidCastException here. Converting through
+            ' Text that is not a number adds no amount test. Converting through
             ' Double and back, then swapping commas for dots, gives a SQL decimal literal: with a
             ' comma culture "12,50" becomes 12.5, then "12,5", then "12.5".
             a = AvereRendiconto.Text
@@ -723,7 +724,7 @@ Partial Friend Class MovimentiFiltri_Pd
 
             If IsNumeric(Text1.Text) Then
                 Sql1 = Sql1 &
-                               "  or P.numerotransazione = " & Text1.Text
+                               "  or P.numerotransazione = " & Replace(CStr(CDbl(Text1.Text)), ",", ".")
             End If
             Sql1 = Sql1 & vbCrLf & "  ))"
 
