@@ -16,12 +16,12 @@ Partial Friend Class MovimentiFiltri_Pd
 
         ContoCreditiIntroiti = Funzioni_leggi_conto_fornitori.Id_ContoIntroiti()
 
-        RisultatoFiltra = "("
+        RisultatoFiltra = "( 1=0"
 
         If Not IsNt(ContoCreditidonor) Then
             ' Account ids are joined as bare numbers, so the column must take a numeric
             ' comparison.
-            RisultatoFiltra = RisultatoFiltra & vbCrLf & " P.idConto=" & ContoCreditidonor
+            RisultatoFiltra = RisultatoFiltra & vbCrLf & " OR P.idConto=" & ContoCreditidonor
         End If
 
         If Not IsNt(ContoCreditidonorloco) Then
@@ -112,7 +112,7 @@ gestioneerrori:
         ' DataInizio.Text is a string compared with a Date, so it is converted implicitly. A
         ' start date in an earlier year moves the lower bound to 1 January of that year, not
         ' to the entered day.
-        If DataInizio.Text < InizioNelCaso Then
+        If Not IsNt(DataInizio.Text) AndAlso DataInizio.Text < InizioNelCaso Then
             InizioNelCaso = DateSerial(Year(DataInizio.Text), 1, 1)
         End If
 
@@ -396,7 +396,7 @@ gestioneerrori:
     ''' <summary>
     ''' Builds the carry-forward range that comes before the entered start date. The result is
     ''' empty unless at least one of C_Conto, C_gruppoMastro and C_Fornitore is set. It is also
-    ''' empty when the start equals C_DataEsercizio or only an end date was entered.
+    ''' empty when the start equals C_DataEsercizio or no start date was entered.
     ''' </summary>
     Private Function F_FiltraDateRip() As String
 
@@ -408,12 +408,12 @@ gestioneerrori:
 
         If IsNt(C_Conto) And IsNt(C_gruppoMastro) And IsNt(C_Fornitore) Then
         Else
-            If DataInizio.Text = C_DataEsercizio Then
+            If Not IsNt(DataInizio.Text) AndAlso DataInizio.Text = C_DataEsercizio Then
             Else
 
-                If Not IsNt(DataInizio.Text) And DataInizio.Text = C_DataEsercizio Then
+                If Not IsNt(DataInizio.Text) AndAlso DataInizio.Text = C_DataEsercizio Then
                 Else
-                    If IsNt(DataInizio.Text) And Not IsNt(DataFine.Text) Then
+                    If IsNt(DataInizio.Text) Then
                     Else
                         If Day(DataInizio.Text) = 1 And Month(DataInizio.Text) = 1 Then
 
