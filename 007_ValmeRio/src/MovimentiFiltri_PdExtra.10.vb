@@ -293,7 +293,11 @@ DopoWhere:
                 campiGroup = campiGroup & vbCrLf & " C.contoreport"
                 campiGroup = campiGroup & vbCrLf & ", C.nomeconto"
                 campiGroup = campiGroup & vbCrLf & ", P.IdConto "
-                campiGroup = campiGroup & vbCrLf & ", P.badge  "
+                If Not (CheckBox1.CheckState = Windows.Forms.CheckState.Checked) Then
+                    campiGroup = campiGroup & vbCrLf & ", P.badge  "
+                Else
+                    campiGroup = campiGroup & vbCrLf & ", C1.Nomesocietà  "
+                End If
 
             End If
         End If
