@@ -467,6 +467,7 @@ Errore:
         ValutaEc.Text = DCValute.Text
         ' The office label joins competence, administrative and filter office names, each added
         ' only when its id is set.
+        SedeEc.Text = ""
         If IsNt(C_SedeCompetenza) = False Then SedeEc.Text = DCSedeComp.Text
         If IsNt(C_SedeAmm) = False Then SedeEc.Text = SedeEc.Text & " " & DCSedeAmm.Text
         If IsNt(C_Sede) = False Then SedeEc.Text = SedeEc.Text & " " & DCSede.Text
@@ -474,7 +475,7 @@ Errore:
     End Sub
 
     Private Sub Command24_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Command24.Click
-        On Error Resume Next
+        On Error GoTo Errore
 
         Dim DataMinimaEs As Date
         ' Here the lower bound is F_DataEsercizio itself, not 1 January of its year as in the
@@ -560,6 +561,10 @@ Errore:
             NomeFile = NomeFile & ValutaEc.Text
         End If
         Call SalvaXls(NomeFile)
+
+        Exit Sub
+Errore:
+        MsgBox(Err.Description)
 
     End Sub
 
