@@ -175,12 +175,12 @@ ErroreExport:
             sql = sql & vbCrLf & "  and  " & "(idValuta =" & C_Valuta & ")"
         End If
         sql = sql + vbCrLf & " GROUP BY  Valute.Descrizione  "
-        sql = sql & vbCrLf & " union "
+        sql = sql & vbCrLf & " union all "
 noInizio:
 
         sql = sql & vbCrLf & " SELECT  "
         sql = sql & vbCrLf & "  P.DataTransazione "
-        sql = sql & vbCrLf & ",  Cast(P.NumeroTransazione AS Char(8)) +' ' + elencosedi.Città As NumeroTransazione"
+        sql = sql & vbCrLf & ",  Cast(P.NumeroTransazione AS Char(8)) +' ' + COALESCE(elencosedi.Città, '') As NumeroTransazione"
         sql = sql & vbCrLf & ",  P.Description "
         sql = sql & vbCrLf & ",  P.Ref_Nr "
         sql = sql & vbCrLf & ",  CAST(P.Spunta AS BIT) as Spunta "

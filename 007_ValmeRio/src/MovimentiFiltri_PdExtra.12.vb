@@ -59,13 +59,13 @@ Partial Class MovimentiFiltri_PdExtra
                 ' Grouping by currency gives one opening row per currency when no currency filter
                 ' is set.
                 sql = sql & vbCrLf & " GROUP BY  Valute.Descrizione  "
-                sql = sql & vbCrLf & " union "
+                sql = sql & vbCrLf & " union all "
             End If
         End If
 
         sql = sql & vbCrLf & " SELECT  "
         sql = sql & vbCrLf & "  P.DataTransazione "
-        sql = sql & vbCrLf & ",  Cast(P.NumeroTransazione AS Char(8)) +' ' + elencosedi.Città As NumeroTransazione"
+        sql = sql & vbCrLf & ",  Cast(P.NumeroTransazione AS Char(8)) +' ' + COALESCE(elencosedi.Città, '') As NumeroTransazione"
         sql = sql & vbCrLf & ",  P.Description "
         sql = sql & vbCrLf & ",  P.Ref_Nr "
         sql = sql & vbCrLf & ",  CAST(P.Spunta AS BIT) as Spunta "
@@ -126,7 +126,7 @@ Partial Class MovimentiFiltri_PdExtra
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
         ' Excel
-        On Error Resume Next
+        On Error GoTo ErrExport
         Conto.Text = DataConti.Text
         DataInizio1.Text = DataInizio.Text
         DataFine1.Text = DataFine.Text
@@ -224,7 +224,10 @@ Partial Class MovimentiFiltri_PdExtra
 
 
         SalvaXls(Nomefile)
+        Exit Sub
 
+ErrExport:
+        MsgBox("Export not completed: " & Err.Description)
     End Sub
 
     Private Sub PrintDgBotton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrintDgBotton.Click
