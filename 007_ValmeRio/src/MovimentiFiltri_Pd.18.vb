@@ -357,9 +357,9 @@ Partial Friend Class MovimentiFiltri_Pd
             VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & " GROUP BY " & vbCrLf & ElencoGruppi
         End If
         ' The second half must repeat the first half's column list exactly, branch for branch.
-        ' Adding or moving a column in only one half breaks the UNION. UNION without ALL also
-        ' merges identical rows from the two halves into one.
-        VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & "UNION SELECT "
+        ' Adding or moving a column in only one half breaks the UNION. With UNION ALL, identical
+        ' rows from the two halves both stay.
+        VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & "UNION ALL SELECT "
         If Check17.CheckState = CheckState.Checked Then
             VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & " OrdineBilancio.Ordine"
             VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & ", OrdineBilancio.IDMacro"

@@ -5,11 +5,11 @@ Partial Friend Class MovimentiFiltri_PdExtra
 
     Private Function RidimensionaSaldiParziali() As String
 
-        ' Builds two grouped SELECTs joined by UNION: opening balances for idmacro 4 and 1, then
+        ' Builds two grouped SELECTs joined by UNION ALL: opening balances for idmacro 4 and 1, then
         ' movements of all other groups. Each option only swaps a real column for a literal, so
         ' both SELECTs always return the same 29 columns in the same order, which the UNION and
-        ' the report layout depend on. With UNION rather than UNION ALL, two identical result rows
-        ' collapse into one.
+        ' the report layout depend on. With UNION ALL, two identical result rows from the two
+        ' halves both stay.
         sql = "SELECT "
         If Check17.CheckState = System.Windows.Forms.CheckState.Checked Then
             sql += vbCrLf & " OrdineBilancio.Ordine"
@@ -386,7 +386,7 @@ Partial Friend Class MovimentiFiltri_PdExtra
 
         'FINE SALDI INIZIALI
 
-        sql += vbCrLf & "UNION SELECT "
+        sql += vbCrLf & "UNION ALL SELECT "
 
         ' The second half must mirror the first SELECT list column for column, so any change above
         ' has to be repeated here.
@@ -608,9 +608,9 @@ Partial Friend Class MovimentiFiltri_PdExtra
         End If
         If Check10.CheckState = System.Windows.Forms.CheckState.Checked Then
             If Len(sql) > l2 Then
-                sql += vbCrLf & ", TitoloBreve "
+                sql += vbCrLf & ", Progetto "
             Else
-                sql += vbCrLf & " TitoloBreve "
+                sql += vbCrLf & " Progetto "
             End If
         End If
         If CheckBox2.CheckState = System.Windows.Forms.CheckState.Checked Then
