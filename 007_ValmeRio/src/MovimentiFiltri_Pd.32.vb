@@ -485,7 +485,9 @@ Partial Friend Class MovimentiFiltri_Pd
                 sStringa = DataGrid1.Rows.Item(DataGrid1.CurrentRow.Index).Cells!Badge.Value
             End If
         Else
-            sStringa = CaricaLikeValore("Contatti", "Badge", "Nomesocietà", CStr(DataGrid1.Rows.Item(DataGrid1.CurrentRow.Index).Cells!Badge.Value))
+            If Not IsNt(DataGrid1.Rows.Item(DataGrid1.CurrentRow.Index).Cells!Badge.Value) Then
+                sStringa = CaricaLikeValore("Contatti", "Badge", "Nomesocietà", CStr(DataGrid1.Rows.Item(DataGrid1.CurrentRow.Index).Cells!Badge.Value))
+            End If
         End If
 
         P_BadgeOri = sStringa
@@ -516,7 +518,9 @@ Partial Friend Class MovimentiFiltri_Pd
                 sStringa = DataGrid2.Rows.Item(DataGrid2.CurrentRow.Index).Cells!Badge.Value
             End If
         Else
-            sStringa = CaricaLikeValore("Contatti", "Badge", "Nomesocietà", CStr(DataGrid2.Rows.Item(DataGrid2.CurrentRow.Index).Cells!Badge.Value))
+            If Not IsNt(DataGrid2.Rows.Item(DataGrid2.CurrentRow.Index).Cells!Badge.Value) Then
+                sStringa = CaricaLikeValore("Contatti", "Badge", "Nomesocietà", CStr(DataGrid2.Rows.Item(DataGrid2.CurrentRow.Index).Cells!Badge.Value))
+            End If
         End If
 
         P_BadgeOri = sStringa

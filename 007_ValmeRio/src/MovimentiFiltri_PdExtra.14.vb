@@ -490,7 +490,9 @@ Partial Friend Class MovimentiFiltri_PdExtra
                 sStringa = DataGrid1.Rows.Item(DataGrid1.CurrentRow.Index).Cells!Badge.Value
             End If
         Else
-            sStringa = CaricaLikeValore("Contatti", "Badge", "Nomesocietà", CStr(DataGrid1.Rows.Item(DataGrid1.CurrentRow.Index).Cells!Badge.Value))
+            If Not IsNt(DataGrid1.Rows.Item(DataGrid1.CurrentRow.Index).Cells!Badge.Value) Then
+                sStringa = CaricaLikeValore("Contatti", "Badge", "Nomesocietà", CStr(DataGrid1.Rows.Item(DataGrid1.CurrentRow.Index).Cells!Badge.Value))
+            End If
         End If
 
         P_BadgeOri = sStringa
@@ -521,7 +523,9 @@ Partial Friend Class MovimentiFiltri_PdExtra
                 sStringa = DataGrid2.Rows.Item(DataGrid2.CurrentRow.Index).Cells!Badge.Value
             End If
         Else
-            sStringa = CaricaLikeValore("Contatti", "Badge", "Nomesocietà", CStr(DataGrid2.Rows.Item(DataGrid2.CurrentRow.Index).Cells!Badge.Value))
+            If Not IsNt(DataGrid2.Rows.Item(DataGrid2.CurrentRow.Index).Cells!Badge.Value) Then
+                sStringa = CaricaLikeValore("Contatti", "Badge", "Nomesocietà", CStr(DataGrid2.Rows.Item(DataGrid2.CurrentRow.Index).Cells!Badge.Value))
+            End If
         End If
 
         P_BadgeOri = sStringa
