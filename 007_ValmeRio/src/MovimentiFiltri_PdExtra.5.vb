@@ -80,7 +80,7 @@ Partial Friend Class MovimentiFiltri_PdExtra
 
 
                     sqlComp &= vbCrLf & "  > "
-                    sqlComp &= MaggioreStringaData(CDate("01/01/" & Year(DataInizio.Text)))
+                    sqlComp &= MaggioreStringaData(CDate("01/01/" & Year(C_DataEsercizio)))
 
                 Else
                     ' With only a start date, balances are still counted from the financial-year
@@ -336,9 +336,9 @@ Partial Friend Class MovimentiFiltri_PdExtra
 
         With Me
 
-            ' A start equal to the financial-year start has nothing before it within the year, so
-            ' no carry-forward is produced.
-            If CDate(DataInizio.Text) = C_DataEsercizio Then
+            ' An empty start, or a start equal to the financial-year start, has nothing before it
+            ' within the year, so no carry-forward is produced.
+            If IsNt(DataInizio.Text) OrElse CDate(DataInizio.Text) = C_DataEsercizio Then
                 GoTo no_data
 
             Else
