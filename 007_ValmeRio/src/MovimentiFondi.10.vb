@@ -421,7 +421,7 @@ Partial Friend Class MovimentiFondi
                 sql = sql & ApriDbSede.Stringa
             Else
                 ' With only a start date given, this branch is taken and finds DataFine empty, so
-                ' no date filter is applied at all.
+                ' only the start date bounds the range, inclusive.
                 If Not IsNothing.IsNt(DataFine.Text) Then
                     If InStr(PosL, sql, "WHERE", vbTextCompare) > 0 Then
                         Pos = -1
@@ -442,6 +442,17 @@ Partial Friend Class MovimentiFondi
                     Else
                         sql = sql + vbCrLf & "  " + "(datatransazione < " + MinoreStringaData(CDate(DataFine.Text)) + ") "
                     End If
+                ElseIf Not IsNothing.IsNt(DataInizio.Text) Then
+                    If InStr(PosL, sql, "WHERE", vbTextCompare) > 0 Then
+                        Pos = -1
+                    End If
+                    Select Case Pos
+                        Case -1
+                            sql = sql + vbCrLf & " and"
+                        Case Else
+                            sql = sql + vbCrLf & " WHERE "
+                    End Select
+                    sql = sql + vbCrLf & "  " + "(datatransazione >= " + StringaData(CDate(DataInizio.Text)) + ") "
                 End If
             End If
             If Not IsNothing.IsNt(Europrelievi.Text) Then
