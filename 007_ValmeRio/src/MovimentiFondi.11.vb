@@ -172,6 +172,10 @@ Partial Friend Class MovimentiFondi
     ' than an older index.
     PosDgv1 = 0
     PosDgv1 = DataGridCBL.CurrentRow.Index
+    If DataGridCBL.CurrentRow Is Nothing Then
+      Me.Cursor = System.Windows.Forms.Cursors.Default
+      Exit Sub
+    End If
     ' If the read fails, On Error Resume Next leaves N_transizione with whatever it held before,
     ' and the IsNt test below then judges that value.
     N_transizione = DataGridCBL.Rows(DataGridCBL.CurrentRow.Index).Cells("numerotransazione").Value
