@@ -38,8 +38,8 @@ Partial Friend Class MovimentiFondi
 	''' it.
 	''' </summary>
 	Private Sub CommandCBL8_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CommandCBL8.Click
-		' Any runtime error up to the query jumps to the label and leaves without output. An
-		' unparsable date in CDate ends up there too.
+		' Any runtime error up to the query jumps to the label, which shows the error and leaves
+		' without output. An unparsable date in CDate ends up there too.
 		On Error GoTo errore_CommandCBL8_Click
 		
 		Dim Riga As Integer
@@ -119,7 +119,7 @@ Partial Friend Class MovimentiFondi
 			sql = sql & vbCrLf & ")"
 		End If
 		' With both dates the range is inclusive (BETWEEN). With only a start date the comparison
-		' is strict (>). With only an end date there is no date filter.
+		' is strict (>). With only an end date the comparison is inclusive (<=).
 		If IsNt(DataInizio.Text) = False Then
 			If IsNt(DataFine.Text) = False Then
 				Stringa = "  and (p.datatransazione between " & StringaData(CDate(DataInizio.Text)) & " and  " & StringaData(CDate(DataFine.Text))
@@ -129,6 +129,8 @@ Partial Friend Class MovimentiFondi
 				Stringa = Stringa & ") "
 			End If
 			sql = sql & Stringa
+		ElseIf IsNt(DataFine.Text) = False Then
+			sql = sql & " and (p.datatransazione <= " & StringaData(CDate(DataFine.Text)) & ") "
 		End If
 		
 		sql = sql & vbCrLf & " GROUP BY    "
@@ -160,8 +162,8 @@ Partial Friend Class MovimentiFondi
 		sql = sql & vbCrLf & "                       progetti AS PR ON P.idprogettorendiconto = PR.ID INNER JOIN"
 		sql = sql & vbCrLf & "                       elencosedi AS elencosedi_1 ON partitadoppiaCollegate.IDSede = elencosedi_1.IdSede"
 		sql = sql & vbCrLf & "                      INNER JOIN  valute ON P1.IdValuta = valute.Id"
-		sql = sql & vbCrLf & "                      INNER JOIN     elencosedi AS ES2 ON P1.IdSedeCompetenza = ES2.IdSede INNER JOIN"
-		sql = sql & vbCrLf & "                       elencosedi AS ES1 ON P.IdSedeCompetenza = ES1.IdSede"
+		sql = sql & vbCrLf & "                      INNER JOIN     elencosedi AS ES2 ON P.IdSedeCompetenza = ES2.IdSede INNER JOIN"
+		sql = sql & vbCrLf & "                       elencosedi AS ES1 ON P1.IdSedeCompetenza = ES1.IdSede"
 		sql = sql & vbCrLf & "  WHERE     "
 		sql = sql & vbCrLf & "  (partitadoppiaCollegate.Form = N'TransfersHQCambiaValutaIE') "
 		sql = sql & vbCrLf & "  AND (NOT (P1.idprogettorendiconto = P.idprogettorendiconto)) "
@@ -188,6 +190,8 @@ Partial Friend Class MovimentiFondi
 				Stringa = Stringa & ")"
 			End If
 			sql = sql & Stringa
+		ElseIf IsNt(DataFine.Text) = False Then
+			sql = sql & " and (p1.datatransazione <= " & StringaData(CDate(DataFine.Text)) & ")"
 		End If
 		
 		sql = sql & vbCrLf & " GROUP BY    "
@@ -200,9 +204,11 @@ Partial Friend Class MovimentiFondi
 		' Sorts the whole union by the first SELECT's aliases. The subtotal grouping on column A
 		' needs rows ordered this way.
 		sql = sql & vbCrLf & " ORDER BY [Pr Credito], [Pr Debito]"
-		' From here on errors are ignored and execution carries on with the next line.
+		' From here on errors are ignored and execution carries on with the next line, except a
+		' failed query, which goes to the label.
 		On Error Resume Next
 		rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic, -1)
+		If Err.Number <> 0 Then GoTo errore_CommandCBL8_Click
 		' Row 1 holds the field names. Colonna starts at 0 from its declaration, so the headers
 		' begin in column A.
 		Riga = 1
@@ -237,7 +243,7 @@ Partial Friend Class MovimentiFondi
 		MyXl.Application.Columns("A:K").Activate()
 		' Subtotals break on every change in column A (Pr Credito), with a page break between
 		' groups and totals below each group.
-		MyXl.Application.Selection.Subtotal(GroupBy:=1, [Function]:=Microsoft.Office.Interop.Excel.XlConsolidationFunction.xlSum, TotalList:=New Object() {7, 8}, Replace_Renamed:=True, PageBreaks:=True, SummaryBelowData:=True)
+		MyXl.Application.Selection.Subtotal(GroupBy:=1, [Function]:=Microsoft.Office.Interop.Excel.XlConsolidationFunction.xlSum, TotalList:=New Object() {3, 4}, Replace_Renamed:=True, PageBreaks:=True, SummaryBelowData:=True)
 		
 		
 		MyXl.Application.Visible = False
@@ -249,5 +255,6 @@ Partial Friend Class MovimentiFondi
 		Exit Sub
 		
 errore_CommandCBL8_Click: 
+		MsgBox(Err.Description)
 	End Sub
 End Class

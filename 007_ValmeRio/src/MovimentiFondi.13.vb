@@ -104,7 +104,7 @@ Partial Friend Class MovimentiFondi
 
 
         ' With both dates the range is BETWEEN, which is inclusive. With only a start date, rows
-        ' strictly after it are kept. An end date given alone is ignored.
+        ' strictly after it are kept. With only an end date, rows up to it are kept (<=).
         If Not IsNt(DataInizio.Text) Then
             If Not IsNt(DataFine.Text) Then
                 ' This half filters on P's date and the second half on P1's date, but both halves
@@ -121,6 +121,8 @@ Partial Friend Class MovimentiFondi
             ' Appended without vbCrLf, so the leading space is what separates it from the previous
             ' clause.
             sql = sql & Stringa
+        ElseIf Not IsNt(DataFine.Text) Then
+            sql = sql & " and (p.datatransazione <= " & StringaData(CDate(DataFine.Text)) & ") "
         End If
 
 
@@ -190,6 +192,8 @@ Partial Friend Class MovimentiFondi
                 Stringa = Stringa & ")"
             End If
             sql = sql & Stringa
+        ElseIf Not IsNt(DataFine.Text) Then
+            sql = sql & " and (p1.datatransazione <= " & StringaData(CDate(DataFine.Text)) & ")"
         End If
 
         ' This ORDER BY sorts the whole UNION, using the first SELECT's column names. Sorting on
