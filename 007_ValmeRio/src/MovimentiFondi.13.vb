@@ -142,8 +142,8 @@ Partial Friend Class MovimentiFondi
         sql = sql & vbCrLf & " P1.ImportoDepositi - P1.ImportoPrelievi AS Debito, "
         sql = sql & vbCrLf & " P1.EuroDepositi - P1.EuroPrelievi AS EuroDebito, "
         sql = sql & vbCrLf & " PR.TitoloBreve AS [Pr Debito],"
-        sql = sql & vbCrLf & " ES1.Città AS [Sede Credito], "
-        sql = sql & vbCrLf & " ES2.Città AS [Sede Debito]"
+        sql = sql & vbCrLf & " ES2.Città AS [Sede Credito], "
+        sql = sql & vbCrLf & " ES1.Città AS [Sede Debito]"
 
 
         sql = sql & vbCrLf & " FROM         partitadoppiaCollegate  INNER JOIN"
@@ -203,6 +203,7 @@ Partial Friend Class MovimentiFondi
 
         On Error Resume Next
         rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+        If Err.Number <> 0 Then Exit Sub
 
         ' Row 1 holds the field names and data starts at row 2. Subtotal reads this header row.
         A = 1
@@ -277,6 +278,7 @@ Partial Friend Class MovimentiFondi
 
             PosStart1 = DataGridCBL.FirstDisplayedScrollingRowIndex
             PosDgv1 = 0
+            If DataGridCBL.CurrentRow Is Nothing Then Exit Sub
 
 
             PosDgv1 = DataGridCBL.CurrentRow.Index
