@@ -215,7 +215,7 @@ Partial Friend Class MovimentiFondi
                         Exit Sub
                     End If
                 Else
-                    If DataGridCBL.RowCount > 65000 Then
+                    If If(CheckBL74.CheckState = System.Windows.Forms.CheckState.Checked, DataGridCBL4, DataGridCBL).RowCount > 65000 Then
                         MsgBox("Rows exceed max allowed by excel, please apply some filters")
                         Exit Sub
                     End If
@@ -280,11 +280,11 @@ Partial Friend Class MovimentiFondi
         tp = "BLines_Comparison"
         SalvaXls(tp)
         Exit Sub
-    ' After the message, Resume Next continues with the statement after the failing one, so a
-    ' failed paste or format step still goes on to the save.
+    ' After the message the export stops, so a failed copy, paste or format step does not go on
+    ' to the save.
     errore:
         MsgBox(Err.Description)
-        Resume Next
+        Exit Sub
     End Sub
 
     Private Sub TraduciFormMovimentiFondi()
