@@ -25,18 +25,17 @@ Partial Friend Class MovimentiFondi
         C_SedeComp = 0
         C_Valuta = 0
 
-        ' These four lookups run while every id is still 0; the Id_ globals are copied into
-        ' the ids only afterwards.
-        DataCombo1.Text = CaricaValore("progetti", "titolobreve", "id", C_Progetto)
-        DataCombo2.Text = CaricaValore("ElencoSedi", "Città", "idSede", C_SedeComp)
-        DataSedeAmm.Text = CaricaValore("ElencoSedi", "Città", "idSede", C_SedeAmm)
-        DCValute.Text = CaricaValore("Valute", "Descrizione", "id", C_Valuta)
-
         If IsNt(Id_Progetto) = False Then C_Progetto = Id_Progetto
 
         If IsNt(Id_Valuta) = False Then C_Valuta = Id_Valuta
 
         If IsNt(Id_SedeCompetenza) = False Then C_SedeComp = Id_SedeCompetenza
+
+        ' These four lookups run after the Id_ globals are copied into the ids.
+        DataCombo1.Text = CaricaValore("progetti", "titolobreve", "id", C_Progetto)
+        DataCombo2.Text = CaricaValore("ElencoSedi", "Città", "idSede", C_SedeComp)
+        DataSedeAmm.Text = CaricaValore("ElencoSedi", "Città", "idSede", C_SedeAmm)
+        DCValute.Text = CaricaValore("Valute", "Descrizione", "id", C_Valuta)
 
         ' Width is captured only when not yet set; height is captured on every load.
         If IsNt(largoInizio) Then largoInizio = Me.Width
@@ -61,12 +60,12 @@ Partial Friend Class MovimentiFondi
         CaricaCB(DataCombo1, sql, "Titolobreve", "id")
 
         On Error Resume Next
-        ' Always reads partitadoppia, whatever NomeContabilità holds. GROUP BY yields one row
+        ' Reads the NomeContabilità table, aliased as partitadoppia. GROUP BY yields one row
         ' per currency id used in the ledger, and the LEFT JOIN keeps ids with no Valute row,
         ' whose description is then null.
         TblInput = " SELECT  partitadoppia.IdValuta, "
         TblInput = TblInput & " valute.Descrizione"
-        TblInput = TblInput & " FROM partitadoppia left JOIN"
+        TblInput = TblInput & " FROM " & NomeContabilità & " AS partitadoppia left JOIN"
         TblInput = TblInput & " valute ON valute.Id = partitadoppia.IdValuta"
         TblInput = TblInput & " GROUP BY partitadoppia.IdValuta, "
         TblInput = TblInput & " valute.Descrizione"
