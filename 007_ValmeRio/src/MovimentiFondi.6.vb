@@ -505,7 +505,7 @@ Partial Friend Class MovimentiFondi
                         Case False
                             sql += vbCrLf & " WHERE "
                     End Select
-                    sql += vbCrLf & "  (datatransazione between " & StringaData(CDate(DataInizio.Text)) & " and  " & StringaData(CDate(DataFine.Text)) & ") "
+                    sql += vbCrLf & "  (datatransazione >= " & StringaData(CDate(DataInizio.Text)) & ") "
                 Else
                     If IsNt(DataFine.Text) = False Then
                         If InStr(PosL, sql, "WHERE", CompareMethod.Text) > 0 Then
