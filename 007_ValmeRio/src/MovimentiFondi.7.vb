@@ -329,6 +329,8 @@ Partial Class MovimentiFondi
         sql = sql & vbCrLf & " Progetti.TitoloBreve"
         If CheckCBL68.CheckState = CheckState.Checked Then
             sql = sql & vbCrLf & " UNION SELECT"
+            PosL = Len(sql)
+            ricorrenze = 0
             sql = sql & vbCrLf & " Progetti.TitoloBreve as Progetto,"
             sql = sql & vbCrLf & " 'ZZ' as contoreport,"
             sql = sql & vbCrLf & " 'Oneri Progetto' as Nomeconto,"
@@ -386,8 +388,7 @@ Partial Class MovimentiFondi
                         Case Else
                             sql = sql & vbCrLf & " WHERE "
                     End Select
-                    sql = sql & vbCrLf & "  (datatransazione between " & StringaData(CDate(DataInizio.Text)) & " and  "
-                    sql = sql & StringaData(CDate(DataFine.Text)) & ") "
+                    sql = sql & vbCrLf & "  (datatransazione >= " & StringaData(CDate(DataInizio.Text)) & ") "
                 Else
                     If IsNt(DataFine.Text) = False Then
                         If InStr(PosL, sql, "WHERE", CompareMethod.Text) > 0 Then
@@ -422,6 +423,7 @@ Partial Class MovimentiFondi
         Elenco3.Clear()
         Dim myReader6 As SqlClient.SqlDataReader = Command03.ExecuteReader()
         Elenco3.Load(myReader6)
+        myReader6.Close()
         Command03.Dispose()
         DataGridCBL3.InitializeLifetimeService()
         Dim Sorter As New BindingSource(Elenco3, Nothing)
@@ -469,6 +471,7 @@ Partial Class MovimentiFondi
         Calcola_totaliCBL()
         Exit Sub
 L0:
+        If Not cs Is Nothing Then cs.Close()
         MsgBox(Err.Description)
     End Sub
 End Class
