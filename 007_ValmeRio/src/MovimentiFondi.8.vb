@@ -388,7 +388,7 @@ Partial Class MovimentiFondi
                             Case Else
                                 SQL = SQL & vbCrLf & " WHERE "
                         End Select
-                    SQL = SQL & vbCrLf & "  (datatransazione between " & StringaData(CDate(DataInizio.Text)) & " and  " & StringaData(CDate(DataFine.Text)) & ") "
+                    SQL = SQL & vbCrLf & "  (datatransazione >= " & StringaData(CDate(DataInizio.Text)) & ") "
                 Else
                     If Not IsNt(DataFine.Text) Then
                         If InStr(PosL, SQL, "WHERE", vbTextCompare) > 0 Then Primo = -1
@@ -418,12 +418,14 @@ Partial Class MovimentiFondi
 
         DataGridCBL4.Visible = True
 
+        Dim CsAperta As Boolean = False
         Apri_Cs()
         Elenco4 = New DataTable
 
-        ' cs is opened by Apri_Cs just above. It is closed by Cs_close only after the grid has
-        ' been bound.
+        ' cs is opened by Apri_Cs just above. It is closed by Cs_close after the grid has
+        ' been bound, or in errore if the query fails first.
         Command04 = cs.CreateCommand
+        CsAperta = True
         Command04.CommandText = SQL
 
         ' The final SQL is kept in StringaExportDataGrid4 so the same query can be used again
@@ -451,6 +453,7 @@ Partial Class MovimentiFondi
         DataGridCBL4.AutoResizeColumns()
         DataGridCBL4.AutoResizeRows()
         Cs_close(cs, Command04)
+        CsAperta = False
 
         DataGridCBL4.Refresh()
         ' The grid is made read-only after binding and resizing. Each column is also set
@@ -502,6 +505,7 @@ Partial Class MovimentiFondi
         Exit Sub
 errore:
         MsgBox(Err.Description)
+        If CsAperta Then Cs_close(cs, Command04)
     End Sub
 
 End Class
