@@ -496,8 +496,7 @@ Partial Class MovimentiFondi
                             sql += vbCrLf & " WHERE "
                     End Select
 
-                    sql += vbCrLf & "  (datatransazione between " & StringaData(CDate(DataInizio.Text)) & " and  "
-                    sql += StringaData(CDate(DataFine.Text)) & ") "
+                    sql += vbCrLf & "  (datatransazione >= " & StringaData(CDate(DataInizio.Text)) & ") "
 
                 Else
 
