@@ -287,7 +287,7 @@ in3:
         PosDgvR = DataGrid1.CurrentRow.Index
         ' The value from ControllaCheckCell is written as the Spunta flag of the current row's
         ' idtransazione.
-        sql = "update partitadoppia set Spunta=" & tmp
+        sql = "update " & NomeContabilità & " set Spunta=" & tmp
         sql = sql & vbCrLf & " where  idtransazione=" & DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("idtransazione").Value
         EseguiSqlComm(sql)
         Ridimensiona()

@@ -71,13 +71,13 @@ Friend Class MovimentiSAL
                 & vbCrLf & "Conti.Idconto, " _
                 & vbCrLf & "NomeConto + ' ' + ContoReport as NomeConto " _
                 & vbCrLf & "From conti " _
-                & vbCrLf & "inner join " & NomeContabilità & " P on P.idconto = conti.idconto " _
-                & vbCrLf & "where " _
-                & vbCrLf & "(P.idprogettorendiconto = " & Id_Progetto & ") "
+                & vbCrLf & "inner join " & NomeContabilità & " P on P.idconto = conti.idconto "
 
             ' Without a project, only the join condition applies.
             If Not IsNt(Id_Progetto) Then
                 sql = sql _
+                    & vbCrLf & "where " _
+                    & vbCrLf & "(P.idprogettorendiconto = " & Id_Progetto & ") " _
                     & vbCrLf & "or " _
                     & vbCrLf & "(conti.idprogetto =  " & Id_Progetto & ") "
             End If
@@ -445,7 +445,7 @@ L0:
                 ' from the SELECT. Under Resume Next, a row that fails is skipped and the loop
                 ' carries on.
                 While C_Rig <> DataGrid1.Rows.Count
-                    sql = "update partitadoppia set Spunta=1 WHERE  idtransazione=" & DataGrid1.Rows(C_Rig).Cells(0).Value
+                    sql = "update " & NomeContabilità & " set Spunta=1 WHERE  idtransazione=" & DataGrid1.Rows(C_Rig).Cells(0).Value
                     EseguiSqlComm(sql)
                     C_Rig += 1
                 End While
@@ -463,7 +463,7 @@ L0:
                 ' Same per-row loop as Ctrl+Z, writing 0 instead of 1.
                 While C_Rig <> DataGrid1.Rows.Count
 
-                    sql = "update partitadoppia set spunta=0 WHERE  idtransazione=" & DataGrid1.Rows(C_Rig).Cells(0).Value
+                    sql = "update " & NomeContabilità & " set spunta=0 WHERE  idtransazione=" & DataGrid1.Rows(C_Rig).Cells(0).Value
                     EseguiSqlComm(sql)
 
                     C_Rig += 1
@@ -586,7 +586,7 @@ L0:
                     PosStart1 = DataGrid1.FirstDisplayedScrollingRowIndex
                     PosDgv1 = DataGrid1.CurrentRow.Index
                     ' Spunta is updated by IDTransazione, so only this line of the entry changes.
-                    sql = "update partitadoppia set Spunta=" & Spunta _
+                    sql = "update " & NomeContabilità & " set Spunta=" & Spunta _
                     & vbCrLf & " where  idtransazione=" & DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("idtransazione").Value
                     EseguiSqlComm(sql)
 
@@ -838,7 +838,7 @@ L0:
             ' 12.345 becomes Int(1234.5) = 1234 and matches a stored 12.34 because each column is
             ' also multiplied by 100. Amounts above about 21,474,836.47 do not fit in an Integer,
             ' and the error goes to L0.
-            Valore = Int((AvereRendiconto.Text + 0) * 100)
+            Valore = Int(CDec(AvereRendiconto.Text + 0) * 100)
             sql = sql & vbCrLf & " and"
             sql = sql & vbCrLf & "  (P.eurodepositi*100 = " & Valore & " or P.europrelievi*100 = " & Valore
             sql = sql & vbCrLf & "  or P.importodepositi*100 = " & Valore & " or P.importoprelievi*100 = " & Valore & ")"
@@ -1026,7 +1026,7 @@ L0:
         End If
 
         If Not IsNt(AvereRendiconto.Text) Then
-            Valore = Int((AvereRendiconto.Text + 0) * 100)
+            Valore = Int(CDec(AvereRendiconto.Text + 0) * 100)
             sql = sql & vbCrLf & "  and"
             sql = sql & vbCrLf & "   (P.eurodepositi*100 = " & Valore & " or P.europrelievi*100 = " & Valore
             sql = sql & vbCrLf & "   or P.importodepositi*100 = " & Valore & " or P.importoprelievi*100 = " & Valore & ")"
@@ -1175,7 +1175,7 @@ L0:
         End If
 
         If Not IsNt(AvereRendiconto.Text) Then
-            Valore = Int((AvereRendiconto.Text + 0) * 100)
+            Valore = Int(CDec(AvereRendiconto.Text + 0) * 100)
             sql = vbCrLf & sql & " and"
             sql = vbCrLf & sql & "  (P.eurodepositi*100 = " & Valore & " or P.europrelievi*100 = " & Valore
             sql = vbCrLf & sql & "  or P.importodepositi*100 = " & Valore & " or P.importoprelievi*100 = " & Valore & ")"
@@ -1452,7 +1452,7 @@ L0:
             DataGrid1.Columns(9).HeaderText = "Avere in Valuta"
             DataGrid1.Columns(11).HeaderText = "Dare Rend"
             DataGrid1.Columns(12).HeaderText = "Avere Rend"
-            DataGrid1.Columns(14).HeaderText = "Tasso"
+            DataGrid1.Columns(13).HeaderText = "Tasso"
             DataGrid1.Columns(18).HeaderText = "Sede Reg."
             DataGrid1.Columns(19).HeaderText = "Sede Comp."
             DataGrid1.Columns(20).HeaderText = "Sede Amm."
@@ -1798,10 +1798,10 @@ L0:
             sql = "SELECT  "
             sql = sql & vbCrLf & "Sum(ImportoDepositi -ImportoPrelievi) As Valuta"
             sql = sql & vbCrLf & ", Sum( DareRendiconto- AvereRendiconto) as Euro"
-            ' The table is PartitaDoppia here, not NomeContabilità, and several filter columns are
+            ' The table is NomeContabilità, as in the grid, and several filter columns are
             ' left unqualified. They resolve only while no column of that name is shared with
             ' Conti.
-            sql = sql & vbCrLf & "FROM PartitaDoppia P"
+            sql = sql & vbCrLf & "FROM " & NomeContabilità & " P"
             sql = sql & vbCrLf & "INNER JOIN Conti cc on Cc.idconto = P.idconto "
             sql = sql & vbCrLf & Id_StringaFiltro
 
@@ -1859,7 +1859,7 @@ L0:
                 .Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
                 ' The query has no GROUP BY, so it returns a single row. SQL returns NULL for a
                 ' SUM over no matching rows, and the IsNt checks guard the additions against that.
-                Do Until .EOF = True
+                Do Until .State = ObjectStateEnum.adStateClosed OrElse .EOF = True
                     If IsNt(.Fields("euro").Value) = False Then
                         Ricevuto_euro += .Fields("euro").Value
                     End If
