@@ -338,7 +338,12 @@ EleErr:
             End If
 
             If CheckBox5.Checked Then
-                sql = sql & vbCrLf & " AND (Saldo = 0 )"
+                If InStr(1, sql, "where") Then
+                    sql = sql & vbCrLf & " and "
+                Else
+                    sql = sql & vbCrLf & " where "
+                End If
+                sql = sql & vbCrLf & " (Saldo = 0 )"
                 sql = sql & vbCrLf & " and  ("
                 sql = sql & vbCrLf & "      IDConto =  " & F_ContoInvii()
 
@@ -431,8 +436,13 @@ EleErr:
         End If
 
 
-        ' When no entry row has Seleziona=0, every balance flag is cleared and the method stops
-        ' before the sync below, so the user cannot remove all opening entries.
+        ' The balance flags are copied onto the entries first; when no entry row then has
+        ' Seleziona=0, every flag is cleared and the method stops, so the user cannot remove all
+        ' opening entries.
+        sql = "update TempAperture" & NomePc & " set   Seleziona = (SELECT Seleziona From TempSaldiAperture" & NomePc
+        sql = sql & vbCrLf & " where  id=TempAperture" & NomePc & ".IdTransazione)"
+        cn.Execute(sql)
+
         sql = "Select IdConto   "
         sql = sql & vbCrLf & "FROM TempAperture" & NomePc & "  WHERE Seleziona=0"
         Dim rs As ADODB.Recordset
@@ -445,6 +455,8 @@ EleErr:
             rs = Nothing
 
             sql = "update TempSaldiAperture" & NomePc & "  set Seleziona=0"
+            cn.Execute(sql)
+            sql = "update TempAperture" & NomePc & "  set Seleziona=0"
             cn.Execute(sql)
             MsgBox("Non puoi cancellare tuute le scritture di aptertura")
             Exit Sub
