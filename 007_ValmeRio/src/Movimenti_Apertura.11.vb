@@ -6,8 +6,8 @@ Partial Friend Class Movimenti_Apertura
         Dim S_Euro As Double
         Dim ric As ADODB.Recordset
 
-        ' The text is converted to Double implicitly. Empty or non-numeric text throws here,
-        ' before the check below can exit.
+        ' The text is converted to Double implicitly, so empty or non-numeric text exits first.
+        If Not IsNumeric(S_EuroSel.Text) Then Exit Sub
         S_Euro = S_EuroSel.Text
         If Not IsNothing.IsNt(S_Euro) Then
             Exit Sub
@@ -140,6 +140,7 @@ Partial Friend Class Movimenti_Apertura
 
             DcContatto.Text = ""
             DcProgetto.Text = ""
+            C_progetto = 0
 
             DcConto.Text = ""
             DcSedeAmm.Text = ""
@@ -583,11 +584,7 @@ Partial Friend Class Movimenti_Apertura
                 EuroprelieviR.Text = FormatNumber(0, 2)
             End If
 
-            If Check1.CheckState = System.Windows.Forms.CheckState.Checked Then
-                RidimensionaSaldi()
-            Else
-                Ridimensiona()
-            End If
+            RidimensionaR()
         End If
     End Sub
 
