@@ -346,9 +346,10 @@ errHandler:
         End If
 
         sql = "update partitadoppiaApertureCanc set   Seleziona = " & valcheck
-        ' The flag is set by transaction number, so every line of that transaction gets the same
+        ' The flag is set by transaction number and site, so every line of that transaction gets the same
         ' value, not just the clicked row.
         sql = sql & vbCrLf & " where  NumeroTransazione=" & DataGridR.Rows(DataGridR.CurrentRow.Index).Cells("NumeroTransazione").Value
+        sql = sql & vbCrLf & " and  IdSede=" & DataGridR.Rows(DataGridR.CurrentRow.Index).Cells("IdSede").Value
         cn.Execute(sql)
 
         ' Turns any leftover -1 into 1 so that it counts in the flagged total.
@@ -438,6 +439,7 @@ L2:
             sql = sql & vbCrLf & "where exists "
             sql = sql & vbCrLf & "           (Select NumeroTransazione from partitadoppiaApertureCanc T "
             sql = sql & vbCrLf & "           where numeroTransazione=partitadoppiaApertureCanc.NumeroTransazione "
+            sql = sql & vbCrLf & "           and T.IdSede=partitadoppiaApertureCanc.IdSede "
             sql = sql & vbCrLf & "           and seleziona =1)"
             cn.Execute(sql)
 
