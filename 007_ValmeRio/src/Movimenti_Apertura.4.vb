@@ -192,7 +192,7 @@ Partial Friend Class Movimenti_Apertura
         cn.Execute(sql)
         sql = "ALTER TABLE  partitadoppiaAperture ADD IdEconP int NULL"
         cn.Execute(sql)
-        sql = "ALTER TABLE  partitadoppiaAperture ADD IDGruppiP int NULL"
+        sql = "ALTER TABLE  partitadoppiaAperture ADD IDGruppiP nvarchar(25) NULL"
         cn.Execute(sql)
 
         'SCRIVO I DATI
