@@ -136,9 +136,9 @@ Partial Class Movimenti_Apertura
 Gest_Errori:
         MsgBox(Err.Description)
         SalvaInTxtComando(sql)
-        ' Resume Next carries on with the next statement, so one failed step does not stop the
-        ' ones after it. Later steps may then work on a partly filled table.
-        Resume Next
+        ' A failed step stops the routine, so later steps and the totals never work on a
+        ' partly filled table.
+        Exit Sub
     End Sub
 
     ''' <summary>
@@ -216,7 +216,7 @@ Gest_Errori:
 Gest_Errori:
         MsgBox(Err.Description)
         SalvaInTxtComando(sql)
-        Resume Next
+        Exit Sub
     End Sub
 
 
