@@ -13,9 +13,9 @@ Partial Class Movimenti_Apertura
     ''' follow the order of the SELECT list.
     ''' </summary>
     Private Sub Ridimensiona()
-        ' With this in force, a failing statement is skipped and the next one runs, so the grid
-        ' can end up only partly set up.
-        On Error Resume Next
+        ' With this in force, a failing statement stops the rebuild and its message is shown to
+        ' the user.
+        On Error GoTo ErroreRidimensiona
         DataGrid1.Visible = True
         DataGridSaldi.Visible = False
         sql = " SELECT "
@@ -187,8 +187,8 @@ ne6:
         If Not IsNothing.IsNt(Europrelievi.Text) Then
             ' Amounts are compared after multiplying by 100. For example, 12.5 becomes 1250 and
             ' matches any of the four amount columns holding 12.50. CDbl reads the text with the
-            ' current culture. Non-numeric text raises an error here, which is skipped, so SVal
-            ' keeps whatever value it held before.
+            ' current culture. Non-numeric text raises an error here, which is shown to the user
+            ' and stops the rebuild.
             SVal = (CDbl(Europrelievi.Text) + 0) * 100
             If InStr(1, sql, "where") <> 0 Then
             Else
@@ -324,7 +324,10 @@ ne8:
             DataGrid1.Rows(0).Selected = False
             DataGrid1.Rows(PosDgv1).Selected = True
         End If
+        Exit Sub
 
+ErroreRidimensiona:
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation)
     End Sub
 
 End Class
