@@ -425,7 +425,7 @@ Partial Friend Class Movimenti_Apertura
                 ' s_locale1 show 0.
                 Saldo_locale = 0
 
-                DataGrid1.Rows(0).Selected = True
+                DataGridSaldi.Rows(0).Selected = True
 
                 On Error Resume Next
 
