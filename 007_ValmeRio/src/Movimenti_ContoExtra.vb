@@ -203,10 +203,10 @@ Partial Friend Class Movimenti_contoExtra
         ' Calcola_totali still run.
         On Error Resume Next
 		
-		' SElab runs here for its side effects. It may fill an empty DataInizio with
-		' F_DataBilancio(), and it clears sql. The next line starts the query text anew.
-		sql = SElab() & " SELECT P.IDTransazione, "
-        sql = " SELECT P.IDTransazione, "
+		' SElab runs here for its result and its side effects. It may fill an empty DataInizio with
+		' F_DataBilancio(), and it clears sql. Its result, empty or a carry-forward SELECT, starts the query text.
+		Dim Riporto As String = SElab()
+        sql = Riporto & " SELECT P.IDTransazione, "
         sql = sql & vbCrLf & " P.DataTransazione, "
         sql = sql & vbCrLf & " P.Datareport, "
         sql = sql & vbCrLf & " cast(P.Spunta as Bit) as Spunta, "
@@ -350,11 +350,12 @@ Partial Friend Class Movimenti_contoExtra
         End If
 
         sql = sql & vbCrLf & " ORDER BY "
-        ' Rows sort by the date Check2 selects, with the transaction number breaking ties.
+        ' Rows sort by the date Check2 selects, with the transaction number breaking ties. ORDER BY
+        ' on a UNION can only use names from the first SELECT, which SElab's aliases keep valid.
         If Check2.CheckState = 1 Then
-            sql = sql & vbCrLf & " p.dataTransazione, p.DataReport,p.NumeroTransazione"
+            sql = sql & vbCrLf & " dataTransazione, DataReport,NumeroTransazione"
         Else
-            sql = sql & vbCrLf & " p.DataReport, p.NumeroTransazione"
+            sql = sql & vbCrLf & " DataReport, NumeroTransazione"
         End If
 
         Apri_Cs()
@@ -512,7 +513,7 @@ Partial Friend Class Movimenti_contoExtra
                         StringaSql &= " FROM "
                         StringaSql = StringaSql & " " & NomeContabilità & " AS P "
                         StringaSql &= " where "
-                        If Check1.CheckState = CheckState.Checked And ContoEconomico() Then
+                        If Check1.CheckState = CheckState.Checked Then
                             StringaSql &= " (NOT EXISTS"
                             StringaSql = StringaSql & " (SELECT idconto FROM  " & NomeContabilità & " AS B "
                             StringaSql &= "  WHERE"
@@ -601,6 +602,7 @@ Partial Friend Class Movimenti_contoExtra
         If IsNt(Sede_Passaggio) Or IsNt(N_transizione) Then
             N_transizione = 0
             Sede_Passaggio = 0
+            Me.Cursor = System.Windows.Forms.Cursors.Default
             Exit Sub
         End If
 
@@ -1092,6 +1094,7 @@ Partial Friend Class Movimenti_contoExtra
 	Private Sub DataGrid1_CellMouseClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles DataGrid1.CellMouseClick
         On Error Resume Next
         If IsNt(DataGrid1.Rows.Count) Then Exit Sub
+        If e.RowIndex < 0 Then Exit Sub
 
         Select Case DataGrid1.Columns(e.ColumnIndex).Name
             Case "Spunta"
