@@ -197,9 +197,9 @@ Friend Class Movimenti_Mae
             ' Every line of the transaction is read, not only those of this account. A transaction
             ' is keyed by number and sede.
             Sql = "SELECT * FROM PartitaDoppia WHERE NumeroTransazione = "
-            Sql += DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("numerotransazione").Value
+            Sql &= DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("numerotransazione").Value
             Sql += " And idsede = "
-            Sql += DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("idsede").Value
+            Sql &= DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("idsede").Value
             N_transizione = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("numerotransazione").Value
             dtc.Open(Sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
             Newdebito = 0
@@ -422,7 +422,7 @@ Friend Class Movimenti_Mae
         If Not IsNt(Id_Progetto) Then
             sql += vbCrLf & " and "
             sql += vbCrLf & " idprogettorendiconto = "
-            sql += Id_Progetto
+            sql &= Id_Progetto
         End If
         sql += vbCrLf & " GROUP BY P.IdValuta, "
         sql += vbCrLf & " valute.Descrizione"
@@ -537,7 +537,7 @@ Friend Class Movimenti_Mae
         If Not IsNt(C_Valuta) Then
             sql += vbCrLf & " and "
             sql += vbCrLf & " P.idValuta = "
-            sql += C_Valuta
+            sql &= C_Valuta
         End If
         ' Spuntati chooses between checked lines, stored as -1, and unchecked ones, where null
         ' also counts as unchecked.
@@ -919,7 +919,7 @@ Friend Class Movimenti_Mae
 
         sql += vbCrLf & " P.idconto = " & Id_conto
 
-        If Not IsNt(DataInizio.Text) And Not IsNt(DataFine.Text) Then
+        If IsDate(DataInizio.Text) And IsDate(DataFine.Text) Then
             ' With both dates the range is inclusive at both ends, and the end date is not moved
             ' to the next day here.
             sql += vbCrLf & " and DataReport between "
@@ -929,7 +929,7 @@ Friend Class Movimenti_Mae
         Else
             Dim QD As DateTime
             Dim QDS As String
-            If Not IsNt(DataFine.Text) Then
+            If IsDate(DataFine.Text) Then
                 QD = vb.DateSerial(Year(DataFine.Text), Month(DataFine.Text), Day(DataFine.Text))
                 ' With only an end date, the bound is midnight of the following day, so lines
                 ' timed during the end day are kept. DateSerial rolls over, so day 31 of a 31-day
@@ -942,7 +942,7 @@ Friend Class Movimenti_Mae
                 sql += Month(QDS) & "-"
                 sql += Day(QDS) & "', 102)"
             Else
-                If Not IsNt(DataInizio.Text) Then
+                If IsDate(DataInizio.Text) Then
                     QD = vb.DateSerial(Year(DataInizio.Text), Month(DataInizio.Text), Day(DataInizio.Text))
                     ' With only a start date, the bound is the day before with a strict
                     ' greater-than. For date-only values this equals DataReport on or after the
@@ -960,7 +960,7 @@ Friend Class Movimenti_Mae
         If Not IsNt(Id_Progetto) Then
             sql += vbCrLf & " and "
             sql += vbCrLf & " idprogettorendiconto = "
-            sql += Id_Progetto
+            sql &= Id_Progetto
         End If
         If Not IsNt(C_Valuta) Then
             sql += vbCrLf & " and "
@@ -987,7 +987,7 @@ Friend Class Movimenti_Mae
             ' The amount is compared in hundredths so that two-decimal values match as whole
             ' numbers. For example, 12.34 becomes 1234 and matches any of the four amount columns
             ' holding 12.34. Int rounds down, so 12.345 also gives 1234 and -12.345 gives -1235.
-            SVal = vb.Int((CDbl(Europrelievi.Text) + 0) * 100)
+            SVal = vb.Int((CDec(Europrelievi.Text) + 0) * 100)
             sql += vbCrLf & "  and (P.eurodepositi*100 = " & SVal & " or P.europrelievi*100 = " & SVal
             sql += vbCrLf & "  or P.importodepositi*100 = " & SVal & " or P.importoprelievi*100 = " & SVal & ")"
         End If
