@@ -587,10 +587,10 @@ eliminabidiend:
         Next
         Cursor = Cursors.Default
         On Error GoTo 0
-        DataGrid1.Rows(0).Selected = False
+        If DataGrid1.Rows.Count > 0 Then DataGrid1.Rows(0).Selected = False
         ' Restores the scroll position and current row that the calling handler saved in PosStart1
         ' and PosDgv1 before the refresh.
-        If Not IsNt(PosDgv1) Then
+        If Not IsNt(PosDgv1) AndAlso PosDgv1 < DataGrid1.Rows.Count AndAlso PosStart1 < DataGrid1.Rows.Count Then
             DataGrid1.FirstDisplayedScrollingRowIndex = PosStart1
             DataGrid1.Rows(DataGrid1.FirstDisplayedScrollingRowIndex).Selected = False
             DataGrid1.Rows(0).Selected = False
