@@ -270,14 +270,14 @@ Errore:
         Dim Txt As String
         Dim data_ok As Boolean
 
-        ' Enter here always reloads, whether or not the end date is valid.
+        ' Enter here reloads when the end date is empty or valid.
         If KeyAscii = 13 Then
             If IsNt(DataFine.Text) = True Then
             Else
                 Txt = DataFine.Text
                 Call Formatta_data(Txt, data_ok)
                 If data_ok = False Then
-                    On Error Resume Next
+                    Exit Sub
                 Else
                     DataFine.Text = Txt
                     Txt = DateSerial(Year(CDate(DataFine.Text)), Month(CDate(DataFine.Text)), Day(CDate(DataFine.Text)) + 1)
@@ -310,8 +310,8 @@ Errore:
                 ' Flagging one line updates every line with the same numerotransazione and idsede,
                 ' matching the per-transaction copy in Command1_Click. The grid stays read-only,
                 ' so the flag changes only in the database and shows after Ridimensiona reloads.
-                sql = "update partitadoppia set Seleziona = " & rc & "  where  numerotransazione=" & DataGrid1.Rows(C_rig).Cells("numerotransazione").Value
-                sql = sql & vbCrLf & " and  idsede=" & DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("idsede").Value
+                sql = "update partitadoppia set Seleziona = " & rc & "  where  numerotransazione=" & DataGrid1.Rows(e.RowIndex).Cells("numerotransazione").Value
+                sql = sql & vbCrLf & " and  idsede=" & DataGrid1.Rows(e.RowIndex).Cells("idsede").Value
                 EseguiSqlComm(sql)
 
                 On Error Resume Next
