@@ -54,8 +54,8 @@ Partial Class Movimenti_Ripartizione2
         Dim DataA As Date
         Dim DataB As String
 
-        ' When both dates are present, BETWEEN includes both ends and filters on DataTransazione.
-        ' A single date filters on DataReport instead.
+        ' When both dates are present, BETWEEN includes both ends and filters on DataTransazione,
+        ' as a single date does.
         If Not IsNothing.IsNt(DataInizio.Text) And Not IsNothing.IsNt(DataFine.Text) Then
             sql = sql & vbCrLf & " and partitadoppia.DataTransazione between "
             sql = sql & StringaData(CDate(DataInizio.Text))
@@ -73,7 +73,7 @@ Partial Class Movimenti_Ripartizione2
                 Else
                     sql = sql & vbCrLf & " and "
                 End If
-                sql = sql & vbCrLf & " DataReport < "
+                sql = sql & vbCrLf & " partitadoppia.DataTransazione < "
                 ' Style 102 makes SQL Server read the text as year-month-day, so the result does
                 ' not depend on the client's regional settings.
                 sql = sql & vbCrLf & "  CONVERT(DATETIME, '"
@@ -91,7 +91,7 @@ Partial Class Movimenti_Ripartizione2
                     Else
                         sql = sql & vbCrLf & " and "
                     End If
-                    sql = sql & vbCrLf & " DataReport > "
+                    sql = sql & vbCrLf & " partitadoppia.DataTransazione > "
                     sql = sql & vbCrLf & "  CONVERT(DATETIME, '"
                     sql = sql & Year(DataB) & "-"
                     sql = sql & Month(DataB) & "-"
@@ -204,7 +204,7 @@ Partial Class Movimenti_Ripartizione2
                 Else
                     sql = sql & vbCrLf & " and "
                 End If
-                sql = sql & vbCrLf & " DataReport < "
+                sql = sql & vbCrLf & " partitadoppia.DataTransazione < "
                 sql = sql & vbCrLf & "  CONVERT(DATETIME, '"
                 sql = sql & Year(DataB) & "-"
                 sql = sql & Month(DataB) & "-"
@@ -218,7 +218,7 @@ Partial Class Movimenti_Ripartizione2
                     Else
                         sql = sql & vbCrLf & " and "
                     End If
-                    sql = sql & vbCrLf & " DataReport > "
+                    sql = sql & vbCrLf & " partitadoppia.DataTransazione > "
                     sql = sql & vbCrLf & "  CONVERT(DATETIME, '"
                     sql = sql & Year(DataB) & "-"
                     sql = sql & Month(DataB) & "-"

@@ -96,7 +96,7 @@ Partial Class Movimenti_Ripartizione2
                 Else
                     sql = sql & vbCrLf & " and "
                 End If
-                sql = sql & vbCrLf & " DataReport < "
+                sql = sql & vbCrLf & " partitadoppia.DataTransazione < "
                 sql = sql & vbCrLf & "  CONVERT(DATETIME, '"
                 ' The date is written as plain year-month-day numbers, so the literal does not
                 ' depend on the client's date format.
@@ -115,7 +115,7 @@ Partial Class Movimenti_Ripartizione2
                     Else
                         sql = sql & vbCrLf & " and "
                     End If
-                    sql = sql & vbCrLf & " DataReport > "
+                    sql = sql & vbCrLf & " partitadoppia.DataTransazione > "
                     sql = sql & vbCrLf & "  CONVERT(DATETIME, '"
                     sql = sql & CStr(Year(LaData2)) & "-"
                     sql = sql & CStr(Month(LaData2)) & "-"
