@@ -56,7 +56,7 @@ Partial Class Movimenti_Ripartizione2
 
         ' When both dates are present, BETWEEN includes both ends and filters on DataTransazione,
         ' as a single date does.
-        If Not IsNothing.IsNt(DataInizio.Text) And Not IsNothing.IsNt(DataFine.Text) Then
+        If IsDate(DataInizio.Text) And Not IsNothing.IsNt(DataFine.Text) Then
             sql = sql & vbCrLf & " and partitadoppia.DataTransazione between "
             sql = sql & StringaData(CDate(DataInizio.Text))
             sql = sql & vbCrLf & " and "
@@ -190,7 +190,7 @@ Partial Class Movimenti_Ripartizione2
         Dim DataA As Date
         Dim DataB As String
 
-        If Not IsNothing.IsNt(DataInizio.Text) And Not IsNothing.IsNt(DataFine.Text) Then
+        If IsDate(DataInizio.Text) And Not IsNothing.IsNt(DataFine.Text) Then
             sql = sql & vbCrLf & " and partitadoppia.DataTransazione between "
             sql = sql & StringaData(CDate(DataInizio.Text))
             sql = sql & vbCrLf & " and "

@@ -76,7 +76,7 @@ Partial Class Movimenti_Ripartizione2
         End If
         ' With both dates, BETWEEN includes both ends. With only one date, a one-sided limit is
         ' used below.
-        If Not IsNt(DataInizio.Text) And Not IsNt(DataFine.Text) Then
+        If IsDate(DataInizio.Text) And Not IsNt(DataFine.Text) Then
             sql = sql & vbCrLf & " and partitadoppia.DataTransazione between "
             sql = sql & StringaData(CDate(DataInizio.Text))
             sql = sql & vbCrLf & " and "

@@ -48,14 +48,14 @@ Partial Friend Class Movimenti_Ripartizione2
         sql = sql & vbCrLf & "  partitadoppia.IdValuta,"
         sql = sql & vbCrLf & "      (SELECT     SUM(Importodepositi - importoprelievi) AS Saldo"
         sql = sql & vbCrLf & "        FROM          partitadoppia P INNER JOIN"
-        sql = sql & vbCrLf & "         conti C ON C.idconto = partitadoppia.idconto"
-        sql = sql & vbCrLf & "       WHERE      partitadoppia.numerotransazione = PartitaDoppiaRipartizioni.numerotransazioneorigine AND partitadoppia.idsede = PartitaDoppiaRipartizioni.idsedeorigine and "
+        sql = sql & vbCrLf & "         conti C ON C.idconto = P.idconto"
+        sql = sql & vbCrLf & "       WHERE      P.numerotransazione = PartitaDoppiaRipartizioni.numerotransazioneorigine AND P.idsede = PartitaDoppiaRipartizioni.idsedeorigine and "
         sql = sql & vbCrLf & "        (c.idmastro = 1 OR"
         sql = sql & vbCrLf & "        c.idmastro = 4)) AS ImportoOriginale,"
         sql = sql & vbCrLf & "     (SELECT     SUM(eurodepositi - europrelievi) AS Saldo"
         sql = sql & vbCrLf & "       FROM          partitadoppia P INNER JOIN"
-        sql = sql & vbCrLf & "        conti C ON C.idconto = partitadoppia.idconto"
-        sql = sql & vbCrLf & "       WHERE      partitadoppia.numerotransazione = PartitaDoppiaRipartizioni.numerotransazioneorigine AND partitadoppia.idsede = PartitaDoppiaRipartizioni.idsedeorigine and "
+        sql = sql & vbCrLf & "        conti C ON C.idconto = P.idconto"
+        sql = sql & vbCrLf & "       WHERE      P.numerotransazione = PartitaDoppiaRipartizioni.numerotransazioneorigine AND P.idsede = PartitaDoppiaRipartizioni.idsedeorigine and "
         sql = sql & vbCrLf & "        (c.idmastro = 1 OR"
         sql = sql & vbCrLf & "        c.idmastro = 4)) AS EuroOriginale,"
         sql = sql & vbCrLf & "  E.Città as Competenza"
@@ -85,15 +85,15 @@ Partial Friend Class Movimenti_Ripartizione2
         End If
 
         ' With both dates, BETWEEN on DataTransazione includes both the start and the end day.
-        If Not IsNt(DataInizio.Text) And Not IsNt(DataFine.Text) Then
+        If IsDate(DataInizio.Text) And Not IsNt(DataFine.Text) Then
             sql = sql & vbCrLf & " and partitadoppia.DataTransazione between "
             sql = sql & StringaData(CDate(DataInizio.Text))
             sql = sql & vbCrLf & " and "
             sql = sql & StringaData(CDate(DataFine.Text))
         Else
-            ' With only an end date, the bound is DataReport before the following day, so any time
-            ' on the end day still matches; DateSerial rolls day 31 of a 31-day month over to day
-            ' 1 of the next month.
+            ' With only an end date, the bound is DataTransazione before the following day, so any
+            ' time on the end day still matches; DateSerial rolls day 31 of a 31-day month over to
+            ' day 1 of the next month.
             If Not IsNt(DataFine.Text) Then
                 Dim W0 As Date = DateSerial(Year(CDate(DataFine.Text)), Month(CDate(DataFine.Text)), Day(CDate(DataFine.Text)))
                 Dim D4 As String = DateSerial(Year(CDate(DataFine.Text)), Month(CDate(DataFine.Text)), Day(CDate(DataFine.Text)) + 1)
@@ -103,7 +103,7 @@ Partial Friend Class Movimenti_Ripartizione2
                 Else
                     sql = sql & vbCrLf & "  where "
                 End If
-                sql = sql & vbCrLf & " DataReport < "
+                sql = sql & vbCrLf & " partitadoppia.DataTransazione < "
                 sql = sql & vbCrLf & "  CONVERT(DATETIME, '"
                 sql = sql & Year(CDate(D4)) & "-"
                 sql = sql & Month(CDate(D4)) & "-"
@@ -111,7 +111,7 @@ Partial Friend Class Movimenti_Ripartizione2
 
             Else
 
-                ' With only a start date, the bound is DataReport after the previous day;
+                ' With only a start date, the bound is DataTransazione after the previous day;
                 ' DateSerial turns day 1 into the last day of the previous month.
                 If Not IsNt(DataInizio.Text) Then
                     Dim W0 As Date = DateSerial(Year(CDate(DataInizio.Text)), Month(CDate(DataInizio.Text)), Day(CDate(DataInizio.Text)))
@@ -121,7 +121,7 @@ Partial Friend Class Movimenti_Ripartizione2
                     Else
                         sql = sql & vbCrLf & "  where "
                     End If
-                    sql = sql & vbCrLf & " DataReport > "
+                    sql = sql & vbCrLf & " partitadoppia.DataTransazione > "
                     sql = sql & vbCrLf & "  CONVERT(DATETIME, '"
                     sql = sql & Year(CDate(D4)) & "-"
                     sql = sql & Month(CDate(D4)) & "-"
@@ -270,7 +270,7 @@ Partial Friend Class Movimenti_Ripartizione2
             sql = sql & vbCrLf & "  and PartitaDoppiaRipartizioni.idsedeorigine=" & C_Sede
         End If
 
-        If Not IsNt(DataInizio.Text) And Not IsNt(DataFine.Text) Then
+        If IsDate(DataInizio.Text) And Not IsNt(DataFine.Text) Then
             sql = sql & vbCrLf & " and partitadoppia.DataTransazione between "
             sql = sql & StringaData(CDate(DataInizio.Text))
             sql = sql & vbCrLf & " and "
@@ -284,7 +284,7 @@ Partial Friend Class Movimenti_Ripartizione2
                 Else
                     sql = sql & vbCrLf & "  where "
                 End If
-                sql = sql & vbCrLf & " DataReport < "
+                sql = sql & vbCrLf & " partitadoppia.DataTransazione < "
                 sql = sql & vbCrLf & "  CONVERT(DATETIME, '"
                 sql = sql & Year(CDate(D4)) & "-"
                 sql = sql & Month(CDate(D4)) & "-"
@@ -300,7 +300,7 @@ Partial Friend Class Movimenti_Ripartizione2
                     Else
                         sql = sql & vbCrLf & "  where "
                     End If
-                    sql = sql & vbCrLf & " DataReport > "
+                    sql = sql & vbCrLf & " partitadoppia.DataTransazione > "
                     sql = sql & vbCrLf & "  CONVERT(DATETIME, '"
                     sql = sql & Year(CDate(D4)) & "-"
                     sql = sql & Month(CDate(D4)) & "-"
