@@ -144,20 +144,20 @@ Partial Friend Class Movimenti_Ripartizione2
         ElseIf Check2.CheckState = CheckState.Checked Then
             'ass. di costi
 
-            If DataGridContollo Is Nothing Then GoTo ControllaExport
+            If DataGridRiassunto Is Nothing Then GoTo ControllaExport
             GetExcel(NomeFolderTemp & "\ExpForm.xlsx")
             MyXl.Application.Visible = True
             FocusSheet("ExpForm")
-            DataGridContollo.SelectAll()
-            Clipboard.SetDataObject(DataGridContollo.GetClipboardContent())
+            DataGridRiassunto.SelectAll()
+            Clipboard.SetDataObject(DataGridRiassunto.GetClipboardContent())
 
         ElseIf Check3.CheckState = CheckState.Checked Then
             If DataGridDett Is Nothing Then GoTo ControllaExport
             GetExcel(NomeFolderTemp & "\ExpForm.xlsx")
             MyXl.Application.Visible = True
             FocusSheet("ExpForm")
-            DataGridContollo.SelectAll()
-            Clipboard.SetDataObject(DataGridContollo.GetClipboardContent())
+            DataGridDett.SelectAll()
+            Clipboard.SetDataObject(DataGridDett.GetClipboardContent())
         End If
         xlSheet.Range("A1").Activate()
         xlSheet.Paste()
