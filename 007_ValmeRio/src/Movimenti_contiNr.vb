@@ -19,7 +19,7 @@ Friend Class Movimenti_contiNr
 
     Dim StringaExportDataGrid1 As String
 
-    Dim Saldo_locale, Ricevuto_locale, Pagato_locale As Integer
+    Dim Saldo_locale, Ricevuto_locale, Pagato_locale As Double
     Dim i As Integer
     Dim C_Valuta, C_SedeAmm, C_Conto As Double
     ''' <summary>
@@ -252,7 +252,8 @@ Friend Class Movimenti_contiNr
             Id_Progetto = Nothing
             C_SedeCompetenza = Nothing
             C_SedeAmm = Nothing
-            C_Badge = 0
+            C_Conto = 0
+            C_Badge = ""
             Europrelievi.Text = ""
             Text1.Text = ""
             Call Ridimensiona()
@@ -494,7 +495,8 @@ Friend Class Movimenti_contiNr
 
     ''' <summary>
     ''' Enter always reloads, even when the date is empty or Formatta_data rejects it. The date
-    ''' filter applies only when both dates are filled.
+    ''' filter applies when both dates are filled, or from the start date when the carry-forward
+    ''' row is present.
     ''' </summary>
     Private Sub Datafine_KeyPress(ByVal eventSender As Object, ByVal eventArgs As KeyPressEventArgs) Handles DataFine.KeyPress
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
@@ -673,6 +675,7 @@ Friend Class Movimenti_contiNr
     Private Sub Movimenti_contiNr_Load(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles MyBase.Load
         TraduciFormMovimenti_contiNR()
         C_Valuta = 0
+        If IsNt(NomeContabilità) Then NomeContabilità = "Partitadoppia"
 
         CaricaCB(DataCombo8, "SELECT  IdContatto, NomeSocietà From contatti ORDER BY NomeSocietà", "nomesocietà", "idcontatto")
 
@@ -803,7 +806,7 @@ Friend Class Movimenti_contiNr
             .Underline = Microsoft.Office.Interop.Excel.XlUnderlineStyle.xlUnderlineStyleNone
         End With
 
-        DataGrid1.Rows(0).Selected = True
+        If DataGrid1.Rows.Count > 0 Then DataGrid1.Rows(0).Selected = True
         xr = 2
         For d = 0 To DataGrid1.Columns.Count - 1
             If DataGrid1.Columns(d).Visible = True Or LCase(DataGrid1.Columns(d).Name) Like "datatransazione" Then
@@ -858,7 +861,8 @@ Friend Class Movimenti_contiNr
         cn.Execute(sql)
         ' When the SElab prefix is not empty it ends in UNION. This SELECT then becomes its second
         ' half, and the ORDER BY at the end sorts the combined result.
-        sql = SElab() & " SELECT P.IDTransazione, "
+        Dim Riporto As String = SElab()
+        sql = Riporto & " SELECT P.IDTransazione, "
         sql = sql & vbCrLf & " P.DataTransazione, "
         sql = sql & vbCrLf & " P.Datareport, "
         sql = sql & vbCrLf & " C.Contoreport, "
@@ -918,15 +922,20 @@ Friend Class Movimenti_contiNr
             sql = sql & vbCrLf & " and "
             sql = sql & vbCrLf & " P.idconto = " & C_Conto
         End If
-        ' Dates filter only when both boxes are filled, and BETWEEN includes both ends. Check2
+        ' Dates filter when both boxes are filled, and BETWEEN includes both ends. With the
+        ' carry-forward row present, the start date alone filters. Check2
         ' picks DataTransazione; otherwise DataReport is used.
-        If IsNt(DataInizio.Text) = False And IsNt(DataFine.Text) = False Then
+        If IsNt(DataInizio.Text) = False And (IsNt(DataFine.Text) = False Or Len(Riporto) > 0) Then
             If Check2.CheckState = CheckState.Checked Then
                 sql = sql & vbCrLf & " and datatransazione  "
             Else
                 sql = sql & vbCrLf & " and DataReport  "
             End If
-            sql = sql & vbCrLf & "  between " & StringaData(CDate(DataInizio.Text)) & " and " & StringaData(CDate(DataFine.Text))
+            If IsNt(DataFine.Text) = False Then
+                sql = sql & vbCrLf & "  between " & StringaData(CDate(DataInizio.Text)) & " and " & StringaData(CDate(DataFine.Text))
+            Else
+                sql = sql & vbCrLf & "  >= " & StringaData(CDate(DataInizio.Text))
+            End If
         End If
         If IsNt(Id_Progetto) = False Then
             sql = sql & vbCrLf & " and "
@@ -948,6 +957,9 @@ Friend Class Movimenti_contiNr
             sql = sql & vbCrLf & " and (P.idValuta = "
             sql = sql & C_Valuta
             sql = sql & vbCrLf & ") "
+        End If
+        If IsNt(C_Badge) = False Then
+            sql = sql & vbCrLf & " and cc.idcontatto = @Badge"
         End If
         If IsNt(Europrelievi.Text) = False Then
             ' The amount filter compares in hundredths. Typing 12.34 becomes 1234 and matches a
@@ -985,6 +997,9 @@ Friend Class Movimenti_contiNr
         Command01.CommandText = sql
         If (IsNt(Text1.Text) = False) Then
             Command01.Parameters.AddWithValue("@Testo", "%" & Text1.Text & "%")
+        End If
+        If IsNt(C_Badge) = False Then
+            Command01.Parameters.AddWithValue("@Badge", C_Badge)
         End If
         ' Only the SQL text is kept here. The @Testo value lives in the parameter collection, not
         ' in this string.
@@ -1084,7 +1099,11 @@ Friend Class Movimenti_contiNr
 
         ' Calcola_totali asks whether to compute balances, so every reload from any filter change
         ' shows that question.
+        Dim SalvaStart1 As Integer = PosStart1
+        Dim SalvaDgv1 As Integer = PosDgv1
         Calcola_totali()
+        PosStart1 = SalvaStart1
+        PosDgv1 = SalvaDgv1
 
         On Error Resume Next
 
