@@ -26,9 +26,9 @@ Partial Friend Class Movimenti_contoImport
         CaricaCB(DataCombo2, sql, "nomeconto", "idconto")
         ' carico il conto precedente
         On Error Resume Next
-        ' The lookup builds name then code, the same order as the Option11 list text. On Error
+        ' The lookup builds the text in the same order as the list loaded above. On Error
         ' Resume Next ignores any lookup or assignment error and keeps the combo as loaded.
-        DataCombo2.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_Conto)
+        DataCombo2.Text = CaricaValore("conti", If(Option11.Checked, "nomeconto + ' ' + contoreport", "contoreport + ' ' + nomeconto"), "idconto", C_Conto)
 
     End Sub
     Private Sub Check2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Check2.Click
