@@ -129,15 +129,18 @@ Partial Friend Class Movimenti_contoImport
         ' This reads partitadoppia for Id_conto, not partitadoppiaextra for C_Conto.
         rrcd1.Open("select sum (eurodepositi-europrelievi) As Saldo from partitadoppia where not seleziona = 0 and  idconto = " & Id_conto, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
-        If rrcd1.EOF = False Then
-            If IsNt(rrcd1("saldo").Value) = False Then
-                ' The second sum is added to the figure already in Rendiconto, so the first query
-                ' must run first. Only selected entries count, scaled by Perc. Example: 1.000,00
-                ' shown, selected balance 500, Perc 20 gives 1.100,00.
-                Rendiconto.Text = FormatNumber(CDbl(Rendiconto.Text) + 0 + (rrcd1("saldo").Value * CDbl(Perc.Text)) / 100, 2)
+        Try
+            If rrcd1.EOF = False Then
+                If IsNt(rrcd1("saldo").Value) = False Then
+                    ' The second sum is added to the figure already in Rendiconto, so the first query
+                    ' must run first. Only selected entries count, scaled by Perc. Example: 1.000,00
+                    ' shown, selected balance 500, Perc 20 gives 1.100,00.
+                    Rendiconto.Text = FormatNumber(CDbl(Rendiconto.Text) + 0 + (rrcd1("saldo").Value * CDbl(Perc.Text)) / 100, 2)
+                End If
             End If
-        End If
-        rrcd1.Close()
+        Finally
+            rrcd1.Close()
+        End Try
     End Sub
     ''' <summary>
     ''' Fills the euro, local and reported totals for Id_conto using every filter on the form.
@@ -166,11 +169,11 @@ Partial Friend Class Movimenti_contoImport
         sql = sql & vbCrLf & " Sum(P.EuroPrelievi) as EuroPrelievi"
 
 
-        sql = sql & vbCrLf & ",  sum (Pe.Eurodepositi-pe.europrelievi) as Rend   "
+        sql = sql & vbCrLf & ",  sum (PE.Rend) as Rend   "
         sql = sql & vbCrLf & " FROM "
         ' The left join lets Rend total the euro balance of the extra rows derived from each
         ' entry, while entries without one still count.
-        sql = sql & vbCrLf & " partitadoppia AS P left Join partitadoppiaextra PE on PE.IdOrigine = p.IDTransazione"
+        sql = sql & vbCrLf & " partitadoppia AS P left Join (select IdOrigine, sum(Eurodepositi-europrelievi) as Rend from partitadoppiaextra group by IdOrigine) PE on PE.IdOrigine = p.IDTransazione"
         sql = sql & vbCrLf & " where "
         sql = sql & vbCrLf & " P.idconto = " & Id_conto
         sql = sql & vbCrLf & " and not exists (select numerotransazione from partitadoppia b"
@@ -259,7 +262,7 @@ Partial Friend Class Movimenti_contoImport
         C_Rend = 0
         ' The query is a single aggregate row. On an empty result the sums come back null, are
         ' skipped, and every total stays 0.
-        Do Until rrcd2.EOF = True
+        Do Until rrcd2.State = ObjectStateEnum.adStateClosed OrElse rrcd2.EOF = True
 
             If IsNt(rrcd2("eurodepositi").Value) = False Then
                 Ricevuto_euro = Ricevuto_euro + rrcd2("eurodepositi").Value
@@ -286,7 +289,7 @@ Partial Friend Class Movimenti_contoImport
         ' separately for euro and local currency.
         Saldo_euro = Ricevuto_euro - Pagato_euro
         Saldo_locale = Ricevuto_locale - Pagato_locale
-        rrcd2.Close()
+        If rrcd2.State <> ObjectStateEnum.adStateClosed Then rrcd2.Close()
 
         s_euro.Text = FormatNumber(Saldo_euro, 2)
         s_locale.Text = FormatNumber(Saldo_locale, 2)
@@ -303,7 +306,7 @@ errdeposito:
     Private Sub DataGrid1_CellMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles DataGrid1.CellMouseClick
         On Error Resume Next
         Dim Flag As Integer
-        If IsNt(DataGrid1.Rows.Count) Then
+        If IsNt(DataGrid1.Rows.Count) Or e.RowIndex < 0 Then
             Exit Sub
         End If
 
