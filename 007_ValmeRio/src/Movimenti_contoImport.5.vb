@@ -272,7 +272,7 @@ Partial Friend Class Movimenti_contoImport
             .Underline = XlUnderlineStyle.xlUnderlineStyleNone
         End With
 
-        DataGrid1.Rows(0).Selected = True
+        If DataGrid1.Rows.Count > 0 Then DataGrid1.Rows(0).Selected = True
 
         Riga = 2
         For C_c = 0 To DataGrid1.Columns.Count - 1
@@ -407,7 +407,7 @@ Partial Friend Class Movimenti_contoImport
             MsgBox(S_WrongDate)
         End If
 
-        If Not IsDate(Gestione_BudgetReportAndSALExtra.DataFine.Text) Then
+        If Not IsDate(Gestione_BudgetReportAndSALExtra.DCInterim.Text) Then
             MsgBox(S_WrongDate)
         End If
 
