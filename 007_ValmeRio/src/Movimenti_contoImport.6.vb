@@ -111,7 +111,7 @@ Partial Friend Class Movimenti_contoImport
 			sql = sql & vbCrLf & " p.idValuta = " & C_Valuta
 		End If
 
-		If Not IsNt(Europrelievi.Text) Then
+		If Not IsNt(Europrelievi.Text) And IsNumeric(Europrelievi.Text) Then
 			' Both sides are scaled by 100 so that 12.5 is compared as 1250. The value is matched
 			' against all four amount columns, in euro and in currency.
 			SVal = (CDbl(Europrelievi.Text) + 0) * 100
@@ -135,7 +135,7 @@ Partial Friend Class Movimenti_contoImport
 		' The final query text is kept so the grid contents can be exported with the same SQL.
 		StringaExportDataGrid1 = Command01.CommandText
 		dt.Clear()
-		dt.Load(Command01.ExecuteReader)
+		Call CaricaTabellaMovimenti(dt)
 		Command01.Dispose()
 		DataGrid1.InitializeLifetimeService()
 		Dim bs As New BindingSource(dt, Nothing)
@@ -188,8 +188,8 @@ Partial Friend Class Movimenti_contoImport
 		DataGrid1.Columns(3).Width = 70
 		DataGrid1.Columns(18).Width = 100
 		DataGrid1.Columns(18).HeaderText = "Sede Reg."
-		' Width 0 hides IdSede in practice, while leaving the column in the grid.
-		DataGrid1.Columns(17).Width = 0
+		' IdSede is hidden, while leaving the column in the grid.
+		DataGrid1.Columns(17).Visible = False
 		For i = 9 To 12
 			DataGrid1.Columns(i).DefaultCellStyle.Format = "#,##0.00"
 			DataGrid1.Columns(i).Width = 120
@@ -226,6 +226,15 @@ Partial Friend Class Movimenti_contoImport
 			DataGrid1.Rows(PosDgv1).Selected = True
 		End If
 
+	End Sub
+
+	Private Sub CaricaTabellaMovimenti(ByVal dt As DataTable)
+		Try
+			dt.Load(Command01.ExecuteReader)
+		Catch
+			Cs_close(cs, Command01)
+			Throw
+		End Try
 	End Sub
 
 	Private Sub Movimenti_contoImport_FormClosed(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
