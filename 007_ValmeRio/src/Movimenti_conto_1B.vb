@@ -37,8 +37,7 @@ Partial Friend Class Movimenti_conto_1B
 
 		Salvataggio()
 		Ridimensiona()
-		' Ridimensiona can return before it reaches Calcola_totali, so the balances are refreshed
-		' here as well.
+		' Ridimensiona also calls Calcola_totali, and the balances are refreshed here as well.
 		Calcola_totali()
 	End Sub
 
@@ -560,7 +559,7 @@ L0:
 			.Shadow = False
 			.Underline = Microsoft.Office.Interop.Excel.XlUnderlineStyle.xlUnderlineStyleNone
 		End With
-		DataGrid1.Rows(0).Selected = True
+		If DataGrid1.Rows.Count > 0 Then DataGrid1.Rows(0).Selected = True
 
 		Riga = 2
 		' Headers go to row 2 and data starts at row 3. Hidden grid columns are skipped in both
@@ -633,7 +632,7 @@ L0:
 
 		On Error Resume Next
 
-		DataCombo1.Text = CaricaValore("elencosedi", "città", "idsede", C_Progetto)
+		DataCombo1.Text = CaricaValore("progetti", "Titolobreve", "ID", C_Progetto)
 		CaricaCB(DataCombo9, "SELECT  IdContatto, NomeSocietà From contatti ORDER BY NomeSocietà", "nomesocietà", "idcontatto")
 
 		On Error Resume Next
@@ -1124,6 +1123,7 @@ L0:
 		Next
 
 		If IsNt(DataGrid1.Rows.Count) Then
+			Calcola_totali()
 			Exit Sub
 		End If
 
