@@ -31,9 +31,7 @@ Partial Friend Class Movimenti_conto_1_14
         C_Badge = 0
         S_Badge = 0
         N_Badge = ""
-        ' The badge is read from Id_Contatto_Nuovo before that ID is zeroed on the next line, so
-        ' these two lines must stay in this order.
-        N_Badge = Funzioni_leggi_conto_fornitori.F_Badge(Id_Contatto_Nuovo)
+        ' The badge is cleared together with the contact ID.
         Id_Contatto_Nuovo = 0
         C_SedeCompetenza_Nuova = 0
         C_Valuta = 0
@@ -200,7 +198,7 @@ Partial Friend Class Movimenti_conto_1_14
         End If
 
 
-        If ValutaIdeale.F_UsaBadge(Id_Conto_Nuovo) = True Then
+        If ValutaIdeale.F_UsaBadge(Id_Conto_Nuovo) = False Then
             N_Badge = ""
         End If
         Cursor = Cursors.AppStarting
