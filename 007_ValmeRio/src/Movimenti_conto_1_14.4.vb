@@ -189,13 +189,13 @@ Partial Friend Class Movimenti_conto_1_14
                     sql = "update bustetesta "
                     sql = sql & vbCrLf & " set idcontatto =" & Id_Contatto_Nuovo
                     sql = sql & vbCrLf & " where  numerotransazione=" & DataGrid1.Rows(C_rig).Cells("numerotransazione").Value
-                    sql = sql & vbCrLf & " and  idsede=" & DataGrid1.Rows(C_rig).Cells("idsede").Value
+                    sql = sql & vbCrLf & " and  idsedelocale=" & DataGrid1.Rows(C_rig).Cells("idsede").Value
                     Call EseguiSqlComm(sql)
 
                     sql = "update percipientitesta "
                     sql = sql & vbCrLf & " set idcontatto =" & Id_Contatto_Nuovo
                     sql = sql & vbCrLf & " where  numerotransazione=" & DataGrid1.Rows(C_rig).Cells("numerotransazione").Value
-                    sql = sql & vbCrLf & " and  idsede=" & DataGrid1.Rows(C_rig).Cells("idsede").Value
+                    sql = sql & vbCrLf & " and  idsedelocale=" & DataGrid1.Rows(C_rig).Cells("idsede").Value
                     Call EseguiSqlComm(sql)
 
                 End If
@@ -272,7 +272,7 @@ Partial Friend Class Movimenti_conto_1_14
                     sql = sql & vbCrLf & " set  idsede = " & C_SedeCompetenza_Nuova
                     sql = sql & vbCrLf & " where  numerotransazione=" & DataGrid1.Rows(C_rig).Cells("numerotransazione").Value
                     sql = sql & vbCrLf & " and  idsedelocale=" & DataGrid1.Rows(C_rig).Cells("idsede").Value
-                    sql = sql & vbCrLf & " and  idprogettorendiconto =10000001"
+                    sql = sql & vbCrLf & " and  idprogetto =10000001"
                     Call EseguiSqlComm(sql)
 
                 End If
@@ -340,7 +340,7 @@ Partial Friend Class Movimenti_conto_1_14
                         sql = sql & vbCrLf & " set  idsede = " & rSede
                         sql = sql & vbCrLf & " where  numerotransazione=" & DataGrid1.Rows(C_rig).Cells("numerotransazione").Value
                         sql = sql & vbCrLf & " and  idsedelocale=" & DataGrid1.Rows(C_rig).Cells("idsede").Value
-                        sql = sql & vbCrLf & " and  idprogettorendiconto =" & C_Progetto
+                        sql = sql & vbCrLf & " and  idprogetto =" & C_Progetto
                         Call EseguiSqlComm(sql)
 
                     End If
