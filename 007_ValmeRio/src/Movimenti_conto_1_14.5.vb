@@ -8,8 +8,8 @@ Partial Friend Class Movimenti_conto_1_14
     ''' </summary>
     Private Sub CorreggiTabelle(ByRef numero As Double, ByRef sede As Double)
         Dim RsT As New ADODB.Recordset
-        ' Any statement that fails resumes at the next one, so the later tables are still
-        ' rewritten even when an earlier update or read fails.
+        ' Any statement that fails stops the move and the error is shown, so the later tables
+        ' are not rewritten after an earlier update or read fails.
         On Error GoTo errore
         sql = "select * from percipientitesta  "
         sql = sql & vbCrLf & " where numerotransazione = " & numero
@@ -77,7 +77,7 @@ Partial Friend Class Movimenti_conto_1_14
         EseguiSqlComm(sql)
         Exit Sub
 errore:
-        Resume Next
+        MsgBox(Err.Description)
     End Sub
     Private Sub DataCombo2_SelectionChangeCommitted(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DataCombo2.SelectionChangeCommitted
         If DataCombo2.SelectedValue Is Nothing = True Then Exit Sub
@@ -191,8 +191,10 @@ errore:
                     ' (idconto1), replacing the ones chosen before.
                     tblinput = "SELECT tipoanagrafica.IdTipoAnagrafica, tipoanagrafica.TipoAnagrafe, " & " tipoanagrafica.IDConto,  tipoanagrafica.idconto1,  contatti.IdContatto " & " FROM contatti INNER JOIN tipoanagrafica ON contatti.IdTipoAnagrafica = tipoanagrafica.IdTipoAnagrafica " & " where idcontatto = " & Id_Contatto_Nuovo & ";"
                     rrcd21.Open(tblinput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-                    Id_Conto_Nuovo = rrcd21!idconto
-                    Id_Gruppo_Nuovo = rrcd21!idconto1
+                    If Not rrcd21.EOF Then
+                        Id_Conto_Nuovo = rrcd21!idconto
+                        Id_Gruppo_Nuovo = rrcd21!idconto1
+                    End If
                     rrcd21.Close()
                     Command2.Focus()
                 End If
@@ -208,9 +210,11 @@ errore:
         ' ids.
         If IsNt(Id_Conto_Nuovo) = False And IsNt(Id_Gruppo_Nuovo) = False Then
             If F_UsaBadge(Id_Conto_Nuovo) = True And F_UsaBadge(Id_conto) = False Then
-                N_Badge = ""
-                N_Badge = F_Badge(Id_Contatto_Nuovo)
-                Id_Contatto_Nuovo = 0
+                If Id_Contatto_Nuovo <> 0 Then
+                    N_Badge = ""
+                    N_Badge = F_Badge(Id_Contatto_Nuovo)
+                    Id_Contatto_Nuovo = 0
+                End If
             Else
                 If F_UsaBadge(Id_conto) = True Then
                     N_Badge = ""
