@@ -6,7 +6,7 @@ Partial Friend Class Movimenti_conto_1_14
     Private Sub Calcola_totali()
         'Totali
 
-        On Error Resume Next
+        On Error GoTo Errore_totali
         s_euro.Text = FormatNumber(0, 2)
         s_locale.Text = FormatNumber(0, 2)
 
@@ -207,6 +207,12 @@ Partial Friend Class Movimenti_conto_1_14
 
         s_euro.Text = FormatNumber(Saldo_euro, 2)
         s_locale.Text = FormatNumber(Saldo_locale, 2)
+        Exit Sub
+Errore_totali:
+        If rrcd2.State <> ObjectStateEnum.adStateClosed Then rrcd2.Close()
+        s_euro.Text = ""
+        s_locale.Text = ""
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation)
 
 
 
