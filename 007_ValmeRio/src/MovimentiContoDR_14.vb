@@ -72,7 +72,7 @@ Friend Class MovimentiContoDR_14
         ' The match is on transaction number plus branch, so ticking one line updates every
         ' PartitaDoppia line of that transaction at that branch, including lines the filter did
         ' not load.
-        sql = Sql & vbCrLf & " EXISTS (SELECT numeroTransazione from TempMov" & NomePc & ""
+        sql = Sql & vbCrLf & " EXISTS (SELECT numeroTransazione from [TempMov" & NomePc & "]"
         sql = Sql & vbCrLf & " Where  numerotransazione = Partitadoppia.NumeroTransazione"
         sql = Sql & vbCrLf & " and  idsede= Partitadoppia.IdSede"
         sql = Sql & vbCrLf & " and  Sel=1)"
@@ -87,7 +87,7 @@ Friend Class MovimentiContoDR_14
         sql = "update partitadoppia "
         sql = Sql & vbCrLf & " set idsedeamm =" & C_SedeAmm_Nuova
         sql = Sql & vbCrLf & " where "
-        sql = Sql & vbCrLf & " EXISTS (SELECT numeroTransazione from TempMov" & NomePc & ""
+        sql = Sql & vbCrLf & " EXISTS (SELECT numeroTransazione from [TempMov" & NomePc & "]"
         sql = Sql & vbCrLf & " Where  numerotransazione = Partitadoppia.NumeroTransazione"
         sql = Sql & vbCrLf & " and  idsede= Partitadoppia.IdSede"
         sql = Sql & vbCrLf & " and  Sel=1)"
@@ -98,7 +98,7 @@ Friend Class MovimentiContoDR_14
         sql = "update acquisti "
         sql = Sql & vbCrLf & " set idsedeamm =" & C_SedeAmm_Nuova
         sql = Sql & vbCrLf & " where "
-        sql = Sql & vbCrLf & " EXISTS (SELECT numeroTransazione from TempMov" & NomePc & ""
+        sql = Sql & vbCrLf & " EXISTS (SELECT numeroTransazione from [TempMov" & NomePc & "]"
         sql = Sql & vbCrLf & " Where  numerotransazione = acquisti.NumeroTransazione"
         sql = Sql & vbCrLf & " and  idsede= acquisti.idsedelocale"
         sql = Sql & vbCrLf & " and  Sel=1)"
@@ -108,7 +108,7 @@ Friend Class MovimentiContoDR_14
         sql = "update acquistipagamenti "
         sql = Sql & vbCrLf & " set idsedeamm =" & C_SedeAmm_Nuova
         sql = Sql & vbCrLf & " where "
-        sql = Sql & vbCrLf & " EXISTS (SELECT numeroTransazione from TempMov" & NomePc & ""
+        sql = Sql & vbCrLf & " EXISTS (SELECT numeroTransazione from [TempMov" & NomePc & "]"
         sql = Sql & vbCrLf & " Where  numerotransazione = acquistipagamenti.NumeroTransazione"
         sql = Sql & vbCrLf & " and  idsede= acquistipagamenti.idsedelocale"
         sql = Sql & vbCrLf & " and  Sel=1)"
@@ -117,7 +117,7 @@ Friend Class MovimentiContoDR_14
         sql = "update BustePaga2024 "
         sql = Sql & vbCrLf & " set idsedeamm =" & C_SedeAmm_Nuova
         sql = Sql & vbCrLf & " where "
-        sql = Sql & vbCrLf & " EXISTS (SELECT numeroTransazione from TempMov" & NomePc & ""
+        sql = Sql & vbCrLf & " EXISTS (SELECT numeroTransazione from [TempMov" & NomePc & "]"
         sql = Sql & vbCrLf & " Where  numerotransazione = BustePaga2024.NumeroTransazione"
         sql = Sql & vbCrLf & " and  idsede= BustePaga2024.IdSede"
         sql = Sql & vbCrLf & " and  Sel=1)"
@@ -127,7 +127,7 @@ Friend Class MovimentiContoDR_14
         sql = "update bustetesta "
         sql = Sql & vbCrLf & " set idsedeamm =" & C_SedeAmm_Nuova
         sql = Sql & vbCrLf & " where "
-        sql = Sql & vbCrLf & " EXISTS (SELECT numeroTransazione from TempMov" & NomePc & ""
+        sql = Sql & vbCrLf & " EXISTS (SELECT numeroTransazione from [TempMov" & NomePc & "]"
         sql = Sql & vbCrLf & " Where  numerotransazione = bustetesta.NumeroTransazione"
         sql = Sql & vbCrLf & " and  idsede= bustetesta.idsedelocale"
         sql = Sql & vbCrLf & " and  Sel=1)"
@@ -137,7 +137,7 @@ Friend Class MovimentiContoDR_14
         sql = "update bustetestapagamento "
         sql = Sql & vbCrLf & " set idsedeamm =" & C_SedeAmm_Nuova
         sql = Sql & vbCrLf & " where "
-        sql = Sql & vbCrLf & " EXISTS (SELECT numeroTransazione from TempMov" & NomePc & ""
+        sql = Sql & vbCrLf & " EXISTS (SELECT numeroTransazione from [TempMov" & NomePc & "]"
         sql = Sql & vbCrLf & " Where  numerotransazione = bustetestapagamento.NumeroTransazione"
         sql = Sql & vbCrLf & " and  idsede= bustetestapagamento.idsedelocale"
         sql = Sql & vbCrLf & " and  Sel=1)"
@@ -147,7 +147,7 @@ Friend Class MovimentiContoDR_14
         sql = "update Transfershq "
         sql = Sql & vbCrLf & " set idsedeamm =" & C_SedeAmm_Nuova
         sql = Sql & vbCrLf & " where "
-        sql = Sql & vbCrLf & " EXISTS (SELECT numeroTransazione from TempMov" & NomePc & ""
+        sql = Sql & vbCrLf & " EXISTS (SELECT numeroTransazione from [TempMov" & NomePc & "]"
         sql = Sql & vbCrLf & " Where  numerotransazione = Transfershq.NumeroTransazione"
         sql = Sql & vbCrLf & " and  idsede= Transfershq.IdSede1"
         sql = Sql & vbCrLf & " and  Sel=1)"
@@ -299,7 +299,7 @@ Friend Class MovimentiContoDR_14
 
         ' This deletes only from the working table; PartitaDoppia keeps its rows. It runs right
         ' after the rebuild, so any ticks are lost too.
-        sql = "DELETE from TempMov" & NomePc & ""
+        sql = "DELETE from [TempMov" & NomePc & "]"
         ' The comparison is strict, so rows dated exactly on the fiscal-year start stay.
         sql = sql & vbCrLf & " Where  DataTransazione <" & StringaData(F_DataEsercizio())
         EseguiSqlComm(sql)
@@ -381,7 +381,7 @@ Friend Class MovimentiContoDR_14
         cn.Execute(sql)
 
 
-        sql = "INSERT INTO TempMov" & NomePc & " ("
+        sql = "INSERT INTO [TempMov" & NomePc & "] ("
         sql = sql & vbCrLf & " Sel "
         sql = sql & vbCrLf & ", IDTransazione"
         sql = sql & vbCrLf & ", DataTransazione"
@@ -488,7 +488,7 @@ Errore:
         sql = sql & vbCrLf & "FROM "
         ' The grid reads the working table, so later changes to PartitaDoppia appear only after
         ' InizializzaTabella rebuilds it.
-        sql = sql & vbCrLf & "TempMov" & NomePc & " AS P "
+        sql = sql & vbCrLf & "[TempMov" & NomePc & "] AS P "
 
         sql = sql & vbCrLf & "LEFT JOIN Valute AS V ON P.IdValuta = V.Id"
         sql = sql & vbCrLf & "LEFT JOIN Progetti  ON P.idprogettorendiconto = Progetti.ID "
@@ -641,7 +641,7 @@ Errore:
         PosStart1 = DataGrid1.FirstDisplayedScrollingRowIndex
         PosDgv1 = DataGrid1.CurrentRow.Index
 
-        sql = "update TempMov" & NomePc & " set Sel= " & C
+        sql = "update [TempMov" & NomePc & "] set Sel= " & C
 
         ' The update is keyed on idtransazione alone, so every working row with that id gets the
         ' same Sel.
@@ -692,7 +692,7 @@ Errore:
             ElseIf e.KeyCode = (Keys.X) Then
                 If MsgBox(S_Ask_UnFlagtAll(), vbQuestion + vbYesNo) = vbNo Then Exit Sub
 
-                sql = "update TempMov" & NomePc & " set Sel=0 "
+                sql = "update [TempMov" & NomePc & "] set Sel=0 "
 
                 EseguiSqlComm(sql)
                 C_rig = C_rig + 1
@@ -702,10 +702,10 @@ Errore:
 
                 ' Clearing first makes Ctrl+Z an exact reset: afterwards only rows dated after the
                 ' start date are ticked.
-                sql = "update TempMov" & NomePc & " set Sel=0 "
+                sql = "update [TempMov" & NomePc & "] set Sel=0 "
                 EseguiSqlComm(sql)
 
-                sql = "update TempMov" & NomePc & " set Sel=1 "
+                sql = "update [TempMov" & NomePc & "] set Sel=1 "
                 sql = sql & vbCrLf & " where "
 
                 ' The value from DataStartElaborazione is concatenated without StringaData, so it

@@ -196,7 +196,7 @@ Partial Friend Class Movimenti_conto_1_14
 
 
         'leggo la recordset   quella dei movimenti da variare 
-        sql = "select * from TempMov" & NomePc & " where sel =1"
+        sql = "select * from [TempMov" & NomePc & "] where sel =1"
         rrcd30.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         Do While rrcd30.EOF = False
 

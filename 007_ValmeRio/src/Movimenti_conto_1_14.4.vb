@@ -361,7 +361,7 @@ Partial Friend Class Movimenti_conto_1_14
 
                 ' TempMov has one table per machine (NomePc). Removing the row here lets
                 ' InizializzaTabella reload the grid without it.
-                sql = "delete from TempMov" & NomePc & " where idtransazione =" & DataGrid1.Rows(C_rig).Cells("idtransazione").Value
+                sql = "delete from [TempMov" & NomePc & "] where idtransazione =" & DataGrid1.Rows(C_rig).Cells("idtransazione").Value
                 cn.Execute(sql)
 
             End If

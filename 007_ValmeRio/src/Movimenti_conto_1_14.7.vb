@@ -20,25 +20,6 @@ Partial Friend Class Movimenti_conto_1_14
 
         CaricaValoriControlli.CaricaCB((DataCombo8), "SELECT  IdContatto, NomeSocietà From contatti ORDER BY NomeSocietà", "nomesocietà", "idcontatto")
 
-        ModuliUniversali.TblInput = " SELECT  partitadoppia.IdValuta, "
-        ModuliUniversali.TblInput = ModuliUniversali.TblInput & " valute.Descrizione"
-        ModuliUniversali.TblInput = ModuliUniversali.TblInput & " FROM partitadoppia left JOIN"
-        ModuliUniversali.TblInput = ModuliUniversali.TblInput & " valute ON valute.Id = partitadoppia.IdValuta"
-        ModuliUniversali.TblInput = ModuliUniversali.TblInput & " where partitadoppia.idconto=" & Id_conto
-        ' The currency list holds only currencies that occur on this account, narrowed to the
-        ' project when one is filtered. GROUP BY gives one row per currency.
-        If Not IsNothing.IsNt(Id_FiltraP) Then
-            C_Progetto = Id_FiltraP
-            ModuliUniversali.TblInput = ModuliUniversali.TblInput & " and "
-            ModuliUniversali.TblInput = ModuliUniversali.TblInput & " idprogettorendiconto = "
-            ModuliUniversali.TblInput = ModuliUniversali.TblInput & Id_FiltraP
-        End If
-        ModuliUniversali.TblInput = ModuliUniversali.TblInput & " GROUP BY partitadoppia.IdValuta, "
-        ModuliUniversali.TblInput = ModuliUniversali.TblInput & " valute.Descrizione"
-        ModuliUniversali.TblInput = ModuliUniversali.TblInput & " ORDER BY "
-        ModuliUniversali.TblInput = ModuliUniversali.TblInput & " valute.Descrizione"
-        CaricaValoriControlli.CaricaCB((DCValute), ModuliUniversali.TblInput, "Descrizione", "IdValuta")
-
         CaricaValoriControlli.CaricaCB((DataCombo1), "SELECT id, titolobreve,idsede from progetti order by titolobreve ", "titolobreve", "id")
 
         CaricaValoriControlli.CaricaCB((ComboBox1), "SELECT id, titolobreve,idsede from progetti order by titolobreve ", "titolobreve", "id")
@@ -78,6 +59,25 @@ Partial Friend Class Movimenti_conto_1_14
             Id_Conto_Nuovo = Id_conto
             rrcd21.Close
         End If
+
+        ModuliUniversali.TblInput = " SELECT  partitadoppia.IdValuta, "
+        ModuliUniversali.TblInput = ModuliUniversali.TblInput & " valute.Descrizione"
+        ModuliUniversali.TblInput = ModuliUniversali.TblInput & " FROM partitadoppia left JOIN"
+        ModuliUniversali.TblInput = ModuliUniversali.TblInput & " valute ON valute.Id = partitadoppia.IdValuta"
+        ModuliUniversali.TblInput = ModuliUniversali.TblInput & " where partitadoppia.idconto=" & Id_conto
+        ' The currency list holds only currencies that occur on this account, narrowed to the
+        ' project when one is filtered. GROUP BY gives one row per currency.
+        If Not IsNothing.IsNt(Id_FiltraP) Then
+            C_Progetto = Id_FiltraP
+            ModuliUniversali.TblInput = ModuliUniversali.TblInput & " and "
+            ModuliUniversali.TblInput = ModuliUniversali.TblInput & " idprogettorendiconto = "
+            ModuliUniversali.TblInput = ModuliUniversali.TblInput & Id_FiltraP
+        End If
+        ModuliUniversali.TblInput = ModuliUniversali.TblInput & " GROUP BY partitadoppia.IdValuta, "
+        ModuliUniversali.TblInput = ModuliUniversali.TblInput & " valute.Descrizione"
+        ModuliUniversali.TblInput = ModuliUniversali.TblInput & " ORDER BY "
+        ModuliUniversali.TblInput = ModuliUniversali.TblInput & " valute.Descrizione"
+        CaricaValoriControlli.CaricaCB((DCValute), ModuliUniversali.TblInput, "Descrizione", "IdValuta")
 
         ' The project is taken only when idprogetto is above 10000001. For example, 10000005 is
         ' used, while 10000001 leaves C_ProgettoCompetenza at 0, so the budget below is read for
@@ -188,7 +188,7 @@ Partial Friend Class Movimenti_conto_1_14
         sql = sql & vbCrLf & ", [idSedeAmm] int NULL"
         sql = sql & vbCrLf & " )"
         cn.Execute(sql)
-        sql = "INSERT INTO TempMov" & NomePc & " ("
+        sql = "INSERT INTO [TempMov" & NomePc & "] ("
         sql = sql & vbCrLf & " Sel "
         sql = sql & vbCrLf & ", IDTransazione"
         sql = sql & vbCrLf & ", DataTransazione"
@@ -290,7 +290,7 @@ Partial Friend Class Movimenti_conto_1_14
         ' start date. Rows dated exactly on T are excluded.
         If Not IsNothing.IsNt(DataInizio.Text) And IsNothing.IsNt(DataFine.Text) Then
             sql = sql & vbCrLf & " and "
-            sql = sql & vbCrLf & " (P.datatransazione > " & T & ")"
+            sql = sql & vbCrLf & " (P.datatransazione > '" & T.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "')"
         Else
             ' When both dates are set, BETWEEN includes both ends. The two "?" markers are filled
             ' by position, so DataInizio must be appended before DataFine.

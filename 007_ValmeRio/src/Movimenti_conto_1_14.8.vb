@@ -32,7 +32,7 @@ Partial Friend Class Movimenti_conto_1_14
         sql += vbCrLf & ",  p.IDConto"
         sql += vbCrLf & ",  p.IDContatto "
         sql += vbCrLf & "FROM "
-        sql += vbCrLf & "TempMov" & NomePc & " AS P "
+        sql += vbCrLf & "[TempMov" & NomePc & "] AS P "
 
         sql += vbCrLf & "LEFT JOIN Valute AS V ON P.IdValuta = V.Id"
         sql += vbCrLf & "LEFT JOIN Progetti  ON P.idprogettorendiconto = Progetti.ID "
@@ -289,7 +289,7 @@ Partial Friend Class Movimenti_conto_1_14
                 PosStart1 = DataGrid1.FirstDisplayedScrollingRowIndex
                 PosDgv1 = DataGrid1.CurrentRow.Index
 
-                sql = "update TempMov" & NomePc & " set Sel= " & R
+                sql = "update [TempMov" & NomePc & "] set Sel= " & R
 
                 sql += vbCrLf & " where " & " idtransazione=" & DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("idtransazione").Value
 
@@ -347,7 +347,7 @@ Partial Friend Class Movimenti_conto_1_14
 
             If ans = MsgBoxResult.No Then Exit Sub
 
-            sql = "update TempMov" & NomePc & " set Sel=0 "
+            sql = "update [TempMov" & NomePc & "] set Sel=0 "
             EseguiSqlComm(sql)
 
             C_rig = C_rig + 1
@@ -361,10 +361,10 @@ Partial Friend Class Movimenti_conto_1_14
 
             If ans = MsgBoxResult.No Then Exit Sub
 
-            sql = "update TempMov" & NomePc & " set Sel=0 "
+            sql = "update [TempMov" & NomePc & "] set Sel=0 "
             EseguiSqlComm(sql)
 
-            sql = "update TempMov" & NomePc & " set Sel=1 "
+            sql = "update [TempMov" & NomePc & "] set Sel=1 "
             sql += vbCrLf & " where "
             sql += vbCrLf & " (datatransazione > " & DataStartElaborazione() & ")"
             '#02<progetto>
