@@ -98,7 +98,7 @@ Partial Friend Class M_RipartisciCor
             LocaleAvere = 0
             SedeDare = 0
             SedeAvere = 0
-            Do While rrcd4.EOF = False
+            Do While rrcd4.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd4.EOF = False
 
                 ' Each row overwrites the origin project, sites, dates and currency, so the last
                 ' row read wins.

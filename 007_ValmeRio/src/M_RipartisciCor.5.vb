@@ -45,7 +45,7 @@ Partial Friend Class M_RipartisciCor
         SedeAvere = 0
         ' All matching rows are summed, but project, office, dates and currency keep the values of
         ' the last row read.
-        Do While rrcd4.EOF = False
+        Do While rrcd4.State = ObjectStateEnum.adStateOpen AndAlso rrcd4.EOF = False
             C_progettoOrigine = rrcd4.Fields("idprogetto").Value
             C_progettorendicontoOrigine = rrcd4.Fields("idprogettorendiconto").Value
             C_SedeCompetenzaOrigine = rrcd4.Fields("idsedecompetenza").Value
@@ -199,7 +199,7 @@ Partial Friend Class M_RipartisciCor
         DataOrigine.Focus()
         Exit Sub
 Errore:
-
+        MsgBox(Err.Description)
     End Sub
 
     ''' <summary>
@@ -250,7 +250,7 @@ Errore:
             'controlla che l'importo sedeDare o SEdeAvere siano minori dell'importo della transizione
             If SedeAvere > ImportoDaRipartire Then
                 MsgBox(S_WrongAmount) 'Importo Errato
-                DareOrigine = FormatNumber(ImportoDaRipartire, 2)
+                AvereOrigine = FormatNumber(ImportoDaRipartire, 2)
             End If
         End If
 
