@@ -35,7 +35,7 @@ Partial Friend Class M_RipartisciCorMR
         On Error Resume Next
         Dim PerctoCampo As Decimal
         PerctoCampo = CDec(PropStorno.Text)
-        If PerctoCampo > 100 Then
+        If Not IsNumeric(PropStorno.Text) OrElse PerctoCampo > 100 Then
             MsgBox(S_WarnNonConsentito)
             Exit Sub
         End If
@@ -43,7 +43,7 @@ Partial Friend Class M_RipartisciCorMR
 
         If IsNt(Dare.Text) And IsNt(avere.Text) Then Exit Sub
         ' An unbalanced split is never saved; the user is sent back to entry instead.
-        If CDbl(saldoeuro.Text) = 0 Then
+        If IsNumeric(saldoeuro.Text) AndAlso CDbl(saldoeuro.Text) = 0 Then
 
         Else
 
@@ -230,7 +230,7 @@ Partial Friend Class M_RipartisciCorMR
 
             If CDbl(SedeAvere) > ImportoDaRipartire Then
                 MsgBox(S_WrongAmount)
-                DareOrigine = FormatNumber(ImportoDaRipartire, 2)
+                AvereOrigine = FormatNumber(ImportoDaRipartire, 2)
             End If
         End If
         ' Only one side of the origin amount stays nonzero. If DareOrigine is set, AvereOrigine is
