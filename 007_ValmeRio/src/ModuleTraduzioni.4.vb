@@ -448,7 +448,10 @@ Partial Module ModuleTraduzioni
                     & " Você tem certeza?  "
             Case "FR"
                 Return "Ils seront facturés toutes les prévisions de reprise coûte Ong " & vbCrLf _
-                    & "siège dans le fichier que vous importez & vbCrLf & Le traitement est effectué par site & vbCrLf & et le fichier Excel peut contenir qu'un seul siège & vbCrLf & vous êtes sûr?  "
+                    & "siège dans le fichier que vous importez " & vbCrLf _
+                    & "Le traitement est effectué par site " & vbCrLf _
+                    & "et le fichier Excel peut contenir qu'un seul siège " & vbCrLf _
+                    & "vous êtes sûr?  "
             Case Else
                 Return "Saranno ricaricate tutte le previsioni di Recupero Oneri Ong  " & vbCrLf _
                     & "della sede contenuta nel file che stai per importare  " & vbCrLf _
@@ -526,11 +529,11 @@ Partial Module ModuleTraduzioni
             Case "EN"
                 Return "Delete it? "
             Case "ES"
-                Return "Quieres cancelar? "
+                Return "Quieres eliminar? "
             Case "PO"
-                Return "Você quer cancelar? "
+                Return "Você quer excluir? "
             Case "FR"
-                Return "Voulez-vous annuler? "
+                Return "Voulez-vous supprimer? "
             Case Else
                 Return "Vuoi cancellare? "
         End Select
