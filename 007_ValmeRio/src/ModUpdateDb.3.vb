@@ -46,6 +46,9 @@ Partial Module ModUpdateDb
                 Loop
             End If
 L0:
+            ' After a jump here the handler stays active, and the On Error Resume Next below would
+            ' not take effect. On Error GoTo -1 ends it.
+            On Error GoTo -1
             .Close()
         End With
 
