@@ -1,0 +1,39 @@
+Imports System.Windows.Forms
+Imports Xunit
+
+''' <summary>
+''' Slips of issue 54 in the review of the opening entries (Movimenti_Apertura), on the company of
+''' Contabilita.
+''' </summary>
+Public Class SvisteIssue54ETests
+    Inherits Contabilita
+    Implements IClassFixture(Of Azienda)
+
+    Private Const Riga = "insert into partitadoppia (NumeroTransazione, IdSede, DataTransazione, DataReport, IdConto, IdGruppo, IdProgetto, IdProgettoRendiconto, IdValuta, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi, Description, IdSedeCompetenza, IdSedeAmm) values (@p0, @p1, @p2, @p2, @p3, @p4, 10000001, 10000001, 1001, @p5, @p6, @p5, @p6, @p7, @p1, @p1)"
+
+    Public Sub New(ditta As Azienda)
+        MyBase.New(ditta)
+    End Sub
+
+    ''' <summary>Opening entries removed (Movimenti_Apertura, list R): a tick on a line of
+    ''' transaction 970 of Roma marks that transaction only, not transaction 970 of Nairobi (the
+    ''' flag was set by number alone).</summary>
+    <Fact>
+    Public Sub LaSpuntaDiUnaRimossaNonMarcaLaStessaNumerazioneDiUnAltraSede()
+        Dim db = Ditta.Db
+        Azienda.Sql(db, "select * into partitadoppiaApertureCanc from partitadoppia where 1 = 0")
+        For Each sede In {1, 2}
+            For Each r In {New Object() {100, 31, 300, 0}, New Object() {200, 52, 0, 300}}
+                Azienda.Sql(db, Riga.Replace("into partitadoppia", "into partitadoppiaApertureCanc"), 970, sede, New Date(2024, 1, 1), r(0), r(1), r(2), r(3), "Apertura")
+            Next
+        Next
+        Dim f = Apri("Movimenti_Apertura")
+        Dim griglia = CType(Controllo(f, "DataGridR"), DataGridView)
+        Azienda.ModaliChiuse(Sub() Azienda.Evento(Controllo(f, "DcContoR"), "OnKeyUp", New KeyEventArgs(Keys.Delete)))
+        Dim roma = griglia.Rows.Cast(Of DataGridViewRow).First(Function(x) Not x.IsNewRow AndAlso CInt(x.Cells("IdSede").Value) = 1)
+        griglia.CurrentCell = roma.Cells("Seleziona")
+        Azienda.ModaliChiuse(Sub() Azienda.Evento(griglia, "OnCellMouseClick", New DataGridViewCellMouseEventArgs(griglia.CurrentCell.ColumnIndex, roma.Index, 0, 0, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))))
+        Dim segnate = Azienda.Sql(db, "select IdSede, count(*) from partitadoppiaApertureCanc where Seleziona = 1 group by IdSede")
+        Assert.Equal({"1:2"}, segnate.Rows.Cast(Of DataRow).Select(Function(x) CInt(x(0)) & ":" & CInt(x(1))))
+    End Sub
+End Class
