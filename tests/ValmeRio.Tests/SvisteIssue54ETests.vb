@@ -2,8 +2,8 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 54 in the review of the opening entries (Movimenti_Apertura), on the company of
-''' Contabilita.
+''' Slips of issue 54 in the movements' filter (MovimentiFiltri_Pd) and in the review of the opening
+''' entries (Movimenti_Apertura), on the company of Contabilita.
 ''' </summary>
 Public Class SvisteIssue54ETests
     Inherits Contabilita
@@ -13,6 +13,30 @@ Public Class SvisteIssue54ETests
 
     Public Sub New(ditta As Azienda)
         MyBase.New(ditta)
+    End Sub
+
+    ''' <summary>Movements (MovimentiFiltri_Pd) of the income accounts, as the year-end closing's
+    ''' list of projects' receivables opens it (F_FiltraInroiti), where only the income account
+    ''' (TabellaContiUtiliTransfersHq 21) is set: the journal lists the lines of that account (the
+    ''' condition began with OR when the donors' account was missing).</summary>
+    <Fact>
+    Public Sub GliIntroitiSiElencanoSenzaIlContoDeiDonatori()
+        For Each r In {New Object() {100, 31, 700, 0}, New Object() {250, 52, 0, 700}}
+            Azienda.Sql(Ditta.Db, Riga, 965, 1, New Date(2024, 6, 3), r(0), r(1), r(2), r(3), "Contributo")
+        Next
+        Azienda.Campo("VariabiliComuni", "NomeContabilità") = "Partitadoppia"
+        Azienda.Campo("VariabiliComuni", "F_FiltraInroiti") = True
+        Try
+            Dim f = Apri("MovimentiFiltri_Pd")
+            Controllo(f, "DataInizio").Text = "01/06/2024"
+            Controllo(f, "DataFine").Text = "30/06/2024"
+            CType(Controllo(f, "Check15"), CheckBox).CheckState = CheckState.Checked
+            Assert.Empty(Clic(f, "Command2"))
+            Dim griglia = CType(Controllo(f, "DataGrid1"), DataGridView)
+            Assert.Equal({250}, griglia.Rows.Cast(Of DataGridViewRow).Where(Function(x) Not x.IsNewRow AndAlso CInt(x.Cells("NumeroTransazione").Value) = 965).Select(Function(x) CInt(x.Cells("IdConto").Value)))
+        Finally
+            Azienda.Campo("VariabiliComuni", "F_FiltraInroiti") = False
+        End Try
     End Sub
 
     ''' <summary>Opening entries removed (Movimenti_Apertura, list R): a tick on a line of
