@@ -4,7 +4,7 @@ Imports Xunit
 ''' Slips of issue 54 in 007's start-up updates (ModUpdateDb) and in the balance-sheet report
 ''' (ModuleBilanci).
 ''' </summary>
-Public Class SvisteIssue54CTests
+Public Class SvisteIssue54cTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 

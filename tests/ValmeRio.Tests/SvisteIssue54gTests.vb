@@ -6,7 +6,7 @@ Imports Xunit
 ''' (MovimentiFiltri_PdExtra): a start date given without an end date, the project charges added
 ''' with no project chosen, the partial balances by project and the account reconciliation.
 ''' </summary>
-Public Class SvisteIssue54GTests
+Public Class SvisteIssue54gTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 

@@ -6,7 +6,7 @@ Imports Xunit
 ''' Correggi_Contabilità opens it), on the company of Contabilita with a cost account and the
 ''' transit account of the splits.
 ''' </summary>
-Public Class SvisteIssue54BTests
+Public Class SvisteIssue54bTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 

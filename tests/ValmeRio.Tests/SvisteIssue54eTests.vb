@@ -5,7 +5,7 @@ Imports Xunit
 ''' Slips of issue 54 in the movements' filter (MovimentiFiltri_Pd) and in the review of the opening
 ''' entries (Movimenti_Apertura), on the company of Contabilita.
 ''' </summary>
-Public Class SvisteIssue54ETests
+Public Class SvisteIssue54eTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 

@@ -5,7 +5,7 @@ Imports Xunit
 ''' Slips of issue 54 in the movements' list of the books (MovimentiFiltri_Pd): the error checks'
 ''' list, a reference typed in the list, the AICS list of an account in two areas.
 ''' </summary>
-Public Class SvisteIssue54FTests
+Public Class SvisteIssue54fTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 

@@ -5,7 +5,7 @@ Imports Xunit
 ''' Slips of issue 54 in the balance attachments (ModuleBilancioAllegati) and in the SAL movements
 ''' form (MovimentiSAL).
 ''' </summary>
-Public Class SvisteIssue54DTests
+Public Class SvisteIssue54dTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 

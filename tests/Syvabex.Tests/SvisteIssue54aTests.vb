@@ -6,7 +6,7 @@ Imports Xunit
 ''' purchase invoices opens it), on a company with a cost account, a bank and the transit account
 ''' of the splits.
 ''' </summary>
-Public Class SvisteIssue54ATests
+Public Class SvisteIssue54aTests
     Implements IClassFixture(Of Azienda), IDisposable
 
     Private ReadOnly Ditta As Azienda
