@@ -4,7 +4,7 @@ Partial Friend Class MovimentiBadge_filtra
 	Inherits System.Windows.Forms.Form
 
     Private Sub Calcola_totaliSaldi()
-        On Error Resume Next
+        On Error GoTo ErrSaldi
         s_euro.Text = FormatNumber(0, 2)
         s_locale.Text = FormatNumber(0, 2)
 
@@ -46,7 +46,7 @@ Partial Friend Class MovimentiBadge_filtra
 
         If Not IsNt(C_Sede) Then
             sql = sql & vbCrLf & "  and "
-            sql = sql & vbCrLf & "  ( idsedecompetenza = " & C_SedeCompetenza
+            sql = sql & vbCrLf & "  ( idsedecompetenza = " & C_Sede
             sql = sql & vbCrLf & " ) "
         End If
         If Not IsNt(C_SedeAmm) Then
@@ -135,6 +135,12 @@ Partial Friend Class MovimentiBadge_filtra
         Saldo_locale = Ricevuto_locale - Pagato_locale
         s_euro.Text = FormatNumber(Saldo_euro, 2)
         s_locale.Text = FormatNumber(Saldo_locale, 2)
+        Exit Sub
+ErrSaldi:
+        If rrcd2.State <> ObjectStateEnum.adStateClosed Then rrcd2.Close()
+        s_euro.Text = ""
+        s_locale.Text = ""
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
     End Sub
     Private Sub Calcola_totaliBiB1()
         On Error Resume Next
@@ -144,6 +150,14 @@ Partial Friend Class MovimentiBadge_filtra
         If MsgBox(S_AskBalances, MsgBoxStyle.Question + MsgBoxStyle.YesNo) = MsgBoxResult.No Then Exit Sub
 
         If IsNt(DataGridSaldiBiB1.Rows.Count) Then Exit Sub
+
+        ' A date that cannot be read would leave its condition out of the query, so no
+        ' balance is shown instead.
+        If (IsNt(DataInizio.Text) = False And Not IsDate(DataInizio.Text)) Or (IsNt(DataFine.Text) = False And Not IsDate(DataFine.Text)) Then
+            s_euro.Text = ""
+            s_locale.Text = ""
+            Exit Sub
+        End If
 
 
         Ricevuto_euro = 0
@@ -273,7 +287,7 @@ in3:
         PosDgvR = DataGrid1.CurrentRow.Index
         ' The value from ControllaCheckCell is written as the Spunta flag of the current row's
         ' idtransazione.
-        sql = "update partitadoppia set Spunta=" & tmp
+        sql = "update " & NomeContabilità & " set Spunta=" & tmp
         sql = sql & vbCrLf & " where  idtransazione=" & DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("idtransazione").Value
         EseguiSqlComm(sql)
         Ridimensiona()

@@ -104,7 +104,7 @@ Partial Friend Class MovimentiFondi
 
 
         ' With both dates the range is BETWEEN, which is inclusive. With only a start date, rows
-        ' strictly after it are kept. An end date given alone is ignored.
+        ' strictly after it are kept. With only an end date, rows up to it are kept (<=).
         If Not IsNt(DataInizio.Text) Then
             If Not IsNt(DataFine.Text) Then
                 ' This half filters on P's date and the second half on P1's date, but both halves
@@ -121,6 +121,8 @@ Partial Friend Class MovimentiFondi
             ' Appended without vbCrLf, so the leading space is what separates it from the previous
             ' clause.
             sql = sql & Stringa
+        ElseIf Not IsNt(DataFine.Text) Then
+            sql = sql & " and (p.datatransazione <= " & StringaData(CDate(DataFine.Text)) & ") "
         End If
 
 
@@ -140,8 +142,8 @@ Partial Friend Class MovimentiFondi
         sql = sql & vbCrLf & " P1.ImportoDepositi - P1.ImportoPrelievi AS Debito, "
         sql = sql & vbCrLf & " P1.EuroDepositi - P1.EuroPrelievi AS EuroDebito, "
         sql = sql & vbCrLf & " PR.TitoloBreve AS [Pr Debito],"
-        sql = sql & vbCrLf & " ES1.Città AS [Sede Credito], "
-        sql = sql & vbCrLf & " ES2.Città AS [Sede Debito]"
+        sql = sql & vbCrLf & " ES2.Città AS [Sede Credito], "
+        sql = sql & vbCrLf & " ES1.Città AS [Sede Debito]"
 
 
         sql = sql & vbCrLf & " FROM         partitadoppiaCollegate  INNER JOIN"
@@ -190,6 +192,8 @@ Partial Friend Class MovimentiFondi
                 Stringa = Stringa & ")"
             End If
             sql = sql & Stringa
+        ElseIf Not IsNt(DataFine.Text) Then
+            sql = sql & " and (p1.datatransazione <= " & StringaData(CDate(DataFine.Text)) & ")"
         End If
 
         ' This ORDER BY sorts the whole UNION, using the first SELECT's column names. Sorting on
@@ -199,6 +203,7 @@ Partial Friend Class MovimentiFondi
 
         On Error Resume Next
         rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+        If Err.Number <> 0 Then Exit Sub
 
         ' Row 1 holds the field names and data starts at row 2. Subtotal reads this header row.
         A = 1
@@ -273,6 +278,7 @@ Partial Friend Class MovimentiFondi
 
             PosStart1 = DataGridCBL.FirstDisplayedScrollingRowIndex
             PosDgv1 = 0
+            If DataGridCBL.CurrentRow Is Nothing Then Exit Sub
 
 
             PosDgv1 = DataGridCBL.CurrentRow.Index

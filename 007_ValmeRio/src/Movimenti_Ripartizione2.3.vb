@@ -76,7 +76,7 @@ Partial Class Movimenti_Ripartizione2
         End If
         ' With both dates, BETWEEN includes both ends. With only one date, a one-sided limit is
         ' used below.
-        If Not IsNt(DataInizio.Text) And Not IsNt(DataFine.Text) Then
+        If IsDate(DataInizio.Text) And Not IsNt(DataFine.Text) Then
             sql = sql & vbCrLf & " and partitadoppia.DataTransazione between "
             sql = sql & StringaData(CDate(DataInizio.Text))
             sql = sql & vbCrLf & " and "
@@ -96,7 +96,7 @@ Partial Class Movimenti_Ripartizione2
                 Else
                     sql = sql & vbCrLf & " and "
                 End If
-                sql = sql & vbCrLf & " DataReport < "
+                sql = sql & vbCrLf & " partitadoppia.DataTransazione < "
                 sql = sql & vbCrLf & "  CONVERT(DATETIME, '"
                 ' The date is written as plain year-month-day numbers, so the literal does not
                 ' depend on the client's date format.
@@ -115,7 +115,7 @@ Partial Class Movimenti_Ripartizione2
                     Else
                         sql = sql & vbCrLf & " and "
                     End If
-                    sql = sql & vbCrLf & " DataReport > "
+                    sql = sql & vbCrLf & " partitadoppia.DataTransazione > "
                     sql = sql & vbCrLf & "  CONVERT(DATETIME, '"
                     sql = sql & CStr(Year(LaData2)) & "-"
                     sql = sql & CStr(Month(LaData2)) & "-"
