@@ -17,11 +17,7 @@ Partial Friend Class MovimentiBadge_filtra
 
             ' A date that cannot be read would leave its condition out of the query, so no
             ' balance is shown instead.
-            If (IsNt(DataInizio.Text) = False And Not IsDate(DataInizio.Text)) Or (IsNt(DataFine.Text) = False And Not IsDate(DataFine.Text)) Then
-                s_euro.Text = ""
-                s_locale.Text = ""
-                Exit Sub
-            End If
+            If DataIlleggibile() Then Exit Sub
 
             ' These are form-level fields shared with Calcola_totaliCB. They must be zeroed before
             ' each run or the += below adds onto the previous result.
@@ -91,11 +87,7 @@ Partial Friend Class MovimentiBadge_filtra
 
             ' A date that cannot be read would leave its condition out of the query, so no
             ' balance is shown instead.
-            If (IsNt(DataInizio.Text) = False And Not IsDate(DataInizio.Text)) Or (IsNt(DataFine.Text) = False And Not IsDate(DataFine.Text)) Then
-                s_euro.Text = ""
-                s_locale.Text = ""
-                Exit Sub
-            End If
+            If DataIlleggibile() Then Exit Sub
 
             Ricevuto_euro = 0
             Pagato_euro = 0
@@ -370,5 +362,16 @@ Partial Friend Class MovimentiBadge_filtra
         End If
     End Sub
 
+
+    ''' <summary>True when a date box holds text that is not a date; the balance boxes are then
+    ''' emptied.</summary>
+    Private Function DataIlleggibile() As Boolean
+        If (IsNt(DataInizio.Text) = False And Not IsDate(DataInizio.Text)) Or (IsNt(DataFine.Text) = False And Not IsDate(DataFine.Text)) Then
+            s_euro.Text = ""
+            s_locale.Text = ""
+            Return True
+        End If
+        Return False
+    End Function
 
 End Class

@@ -153,11 +153,7 @@ ErrSaldi:
 
         ' A date that cannot be read would leave its condition out of the query, so no
         ' balance is shown instead.
-        If (IsNt(DataInizio.Text) = False And Not IsDate(DataInizio.Text)) Or (IsNt(DataFine.Text) = False And Not IsDate(DataFine.Text)) Then
-            s_euro.Text = ""
-            s_locale.Text = ""
-            Exit Sub
-        End If
+        If DataIlleggibile() Then Exit Sub
 
 
         Ricevuto_euro = 0
