@@ -5,6 +5,8 @@ Imports System.Data.SqlClient
 Partial Friend Class Movimenti_conto_1_14
     Inherits System.Windows.Forms.Form
 
+    Private Shared ReadOnly FontColonneGriglia As New Font("Microsoft Sans Serif", 10.2!, GraphicsUnit.Pixel)
+
     Private Sub Ridimensiona()
         sql = "SELECT "
 
@@ -181,7 +183,7 @@ Partial Friend Class Movimenti_conto_1_14
         If DataGrid1.DataSource IsNot Nothing Then
             For Each column As DataGridViewColumn In DataGrid1.Columns
                 column.HeaderCell = New DataGridViewAutoFilterColumnHeaderCell(column.HeaderCell)
-                column.DefaultCellStyle.Font = New Font("Microsoft Sans Serif", 10.2!, GraphicsUnit.Pixel)
+                column.DefaultCellStyle.Font = FontColonneGriglia
             Next
         End If
 
@@ -250,6 +252,12 @@ Partial Friend Class Movimenti_conto_1_14
         End If
 
     End Sub
+    Private Function PulisciTestoRicerca(ByVal testo As String) As String
+        For Each car As String In New String() {",", "!", "\", """", "£", "$", "&", "/", "(", ")", "=", "?", "^", "'", "*", "+", "[", "]", "#", "@", "§", ".", ";", ":", "-"}
+            testo = Replace(testo, car, "%")
+        Next
+        Return testo
+    End Function
     Private Sub Text1_Enter(sender As Object, e As EventArgs) Handles Text1.Enter
         With Text1
             .Select(0, Len(.Text))
@@ -284,6 +292,7 @@ Partial Friend Class Movimenti_conto_1_14
         Select Case LCase(c)
 
             Case "sel"
+                On Error GoTo L0
                 R = ControllaCheckCell(DataGrid1, e.ColumnIndex)
 
                 PosStart1 = DataGrid1.FirstDisplayedScrollingRowIndex
@@ -295,9 +304,12 @@ Partial Friend Class Movimenti_conto_1_14
 
                 EseguiSqlComm(sql)
 
-                On Error Resume Next
+                On Error GoTo L0
                 Ridimensiona()
         End Select
+        Exit Sub
+L0:
+        MsgBox(Err.Description)
     End Sub
     Private Sub DataGrid1_KeyUp(sender As Object, e As KeyEventArgs) Handles DataGrid1.KeyUp
         Dim ans As MsgBoxResult
@@ -422,6 +434,20 @@ Partial Friend Class Movimenti_conto_1_14
                         sql += vbCrLf & "( datatransazione < " & MinoreStringaData(DataFine.Text) & ")"
                     End If
                 End If
+            End If
+
+            If Not IsNt(Text1.Text) Then
+                Dim testoRicerca As String = PulisciTestoRicerca(Text1.Text)
+                sql += vbCrLf & " and (  "
+                sql += vbCrLf & " description like  " & "'%" & testoRicerca & "%'"
+                sql += vbCrLf & " or "
+                sql += vbCrLf & " Ref_Nr like  " & "'%" & testoRicerca & "%' or badge like '%" & Replace(Text1.Text, "'", "''") & "%'"
+                sql += vbCrLf & " ) "
+            End If
+
+            If Not IsNt(S_Badge) Then
+                sql += vbCrLf & " and "
+                sql += vbCrLf & " ( badge = '" & Replace(S_Badge, "'", "''") & "' ) "
             End If
 
             On Error GoTo L0
