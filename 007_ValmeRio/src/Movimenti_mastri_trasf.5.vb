@@ -94,7 +94,7 @@ Partial Friend Class Movimenti_mastri_trasf
 
 		' From here a failing statement jumps to Errorsql, which shows the message, saves the SQL
 		' text and resumes at the next statement. The other boxes are still filled, and a box
-		' whose query failed keeps its earlier text.
+		' whose query failed may keep its earlier text.
 		On Error GoTo Errorsql
 		rs.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
@@ -270,13 +270,14 @@ Partial Friend Class Movimenti_mastri_trasf
 		sql = sql & vbCrLf & "             )"
 
 		' With GROUP BY and this HAVING the query returns one row or none. When nothing matches
-		' there is no row at all, so EOF is true and the box is left as it was.
+		' there is no row at all, so EOF is true and the box shows the preset zero.
 		sql = sql & vbCrLf & " GROUP BY gruppicoge.IdGruppi"
 		sql = sql & vbCrLf & " HAVING        (gruppicoge.IdGruppi = N'C.II.5.01.3')"
 
 		On Error GoTo Errorsql
 		rs2.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
+		F_allocated.Text = FormatNumber(0, 2)
 		If rs2.EOF = False Then
 			If IsNt(rs2.Fields("saldo").Value) = False Then
 				F_allocated.Text = FormatNumber(rs2.Fields("saldo").Value, 2)
@@ -325,6 +326,7 @@ Partial Friend Class Movimenti_mastri_trasf
 		On Error GoTo Errorsql
 		rs2.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
+		F_Available.Text = FormatNumber(0, 2)
 		If rs2.EOF = False Then
 			If IsNt(rs2.Fields("saldo").Value) = False Then
 				F_Available.Text = FormatNumber(rs2.Fields("saldo").Value, 2)
@@ -428,6 +430,7 @@ Partial Friend Class Movimenti_mastri_trasf
 		''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
 
 
+		TextBox4.Text = FormatNumber(0, 2)
 		If rs2.EOF = False Then
 			If IsNt(rs2.Fields("Saldo").Value) = False Then
 				TextBox4.Text = FormatNumber(rs2.Fields("Saldo").Value, 2)
@@ -476,8 +479,8 @@ Partial Friend Class Movimenti_mastri_trasf
 
 		If IsNt((Europrelievi.Text)) = False Then
 			' The filter amount is turned into whole cents, e.g. 12.50 gives 1250. CDbl reads the
-			' text with the current culture, and CInt overflows for amounts above 21,474,836.47.
-			Valore = CInt((CDbl((Europrelievi.Text)) + (0)) * 100)
+			' text with the current culture, and CLng holds amounts well above 21,474,836.47.
+			Valore = CLng((CDbl((Europrelievi.Text)) + (0)) * 100)
 			ApriDbSede.Stringa = Valore
 			ApriDbSede.Stringa = Replace(ApriDbSede.Stringa, ",", ".")
 			' Multiplying the stored columns by 100 compares in cents on both sides. The amount

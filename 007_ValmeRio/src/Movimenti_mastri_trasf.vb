@@ -123,7 +123,7 @@ Partial Friend Class Movimenti_mastri_trasf
 	Dim C_SedeAmm As Double
 	Dim C_Progetto As Double
 	Dim Val_Data As String
-	Dim Valore As Integer
+	Dim Valore As Long
 	Dim valida As Boolean
 	''' <summary>
 	''' Arrays declared without bounds are Nothing until ReDim sizes them, and reading one before
