@@ -258,6 +258,7 @@ Partial Friend Class Movimenti_mastri_trasf
         SElab = SElab & vbCrLf & " FROM "
         SElab = SElab & vbCrLf & " Partitadoppia AS P "
         SElab = SElab & vbCrLf & " LEFT JOIN Valute AS V ON P.IdValuta = V.Id "
+        Dim sql As String = ""
         ' Keeps transactions of the same office that have at least one line on a transfer account.
         ' Optional accounts are added only when IsNt reports them as configured.
         sql = sql & vbCrLf & " where "
@@ -378,6 +379,7 @@ Partial Friend Class Movimenti_mastri_trasf
         End If
         ' The comparison is strictly less than, so movements dated on the start day itself are
         ' left out of the carried-forward total.
+        SElab = SElab & sql
         SElab = SElab & " and (DataReport <  " & StringaData(CDate(DataInizio.Text)) & ")"
 
         ' Each filter is added only when its form-level value is set, so an unset filter does not
