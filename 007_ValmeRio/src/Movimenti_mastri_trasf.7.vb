@@ -266,7 +266,12 @@ Partial Friend Class Movimenti_mastri_trasf
             ' The amount is compared in cents so decimal rounding does not spoil the match. For
             ' example, 12.34 becomes 1234, tested against all four amount columns times 100. CDbl
             ' reads the text with the current regional decimal separator.
-            Valore = CInt((CDbl(Me.Europrelievi.Text) + 0) * 100)
+            Err.Clear()
+            Valore = CLng((CDbl(Me.Europrelievi.Text) + 0) * 100)
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description)
+                Exit Sub
+            End If
             ApriDbSede.Stringa = CStr(Valore)
             ApriDbSede.Stringa = Replace(ApriDbSede.Stringa, ",", ".")
             sql = sql & vbCrLf & "  and (P.eurodepositi*100 = " & Valore & " or P.europrelievi*100 = " & Valore
