@@ -155,9 +155,9 @@ Module NomeTabellaBdg
 
             On Error GoTo errore
 
-            ' Only the first row of each ascending query is read. SQL Server sorts NULLs first in
-            ' ascending order, so a null in that row leaves dataM unchanged for that column.
-            .Open("Select DataReport as Data  from " & NomeContabilità & " where idprogetto = " & C_Progetto & " order by DataReport", cn, adOpenKeyset, adLockPessimistic)
+            ' Only the first row of each ascending query is read. Null dates are left out, so that
+            ' row holds the earliest date whenever one exists.
+            .Open("Select DataReport as Data  from " & NomeContabilità & " where idprogetto = " & C_Progetto & " and DataReport is not null order by DataReport", cn, adOpenKeyset, adLockPessimistic)
             If Not .EOF Then
                 If Not IsNt(.Fields("data").Value) Then
                     datax = .Fields("data").Value
@@ -169,7 +169,7 @@ Module NomeTabellaBdg
 
             On Error GoTo errore
 
-            .Open("Select datatransazione as Data  from " & NomeContabilità & " where idprogetto = " & C_Progetto & " order by datatransazione", cn, adOpenKeyset, adLockPessimistic)
+            .Open("Select datatransazione as Data  from " & NomeContabilità & " where idprogetto = " & C_Progetto & " and datatransazione is not null order by datatransazione", cn, adOpenKeyset, adLockPessimistic)
             If Not .EOF Then
                 If Not IsNt(.Fields("data").Value) Then
                     datax = .Fields("data").Value
@@ -181,7 +181,7 @@ Module NomeTabellaBdg
 
 
 
-            .Open("Select datafattura as Data  from " & NomeContabilità & " where idprogetto = " & C_Progetto & " order by datafattura", cn, adOpenKeyset, adLockPessimistic)
+            .Open("Select datafattura as Data  from " & NomeContabilità & " where idprogetto = " & C_Progetto & " and datafattura is not null order by datafattura", cn, adOpenKeyset, adLockPessimistic)
             If Not .EOF Then
                 If Not IsNt(.Fields("data").Value) Then
                     datax = .Fields("data").Value
@@ -269,7 +269,7 @@ errore:
         With rsx
             On Error GoTo errore
 
-            .Open("Select DataReport as Data  from " & NomeContabilità & " where idprogetto = " & C_Progetto & " order by DataReport", cn, adOpenKeyset, adLockPessimistic)
+            .Open("Select DataReport as Data  from " & NomeContabilità & " where idprogetto = " & C_Progetto & " and DataReport is not null order by DataReport", cn, adOpenKeyset, adLockPessimistic)
             If Not .EOF Then
                 If Not IsNt(.Fields("data").Value) Then
                     datax = .Fields("data").Value
@@ -326,7 +326,6 @@ errore:
     Public Function F_DataMaxDocProgetto(ByVal C_Progetto As Double) As String
         F_DataMaxDocProgetto = ""
         Dim rsx As New ADODB.Recordset
-c:
         On Error GoTo c
 
         With rsx
@@ -359,7 +358,10 @@ c:
 
 
         End With
+        Exit Function
 
+c:
+        Exit Function
     End Function
     ''' <summary>
     ''' Returns the start date as text, or "" for a null id or a missing row.
@@ -403,7 +405,7 @@ c:
         TblInput = "Select * from Progetti where id = " & C_Progetto
         With rsPr
             .Open(TblInput, cn, adOpenKeyset, adLockPessimistic)
-            If Not .EOF Then F_DataProroga = .Fields("IdDateProroga").Value
+            If Not .EOF AndAlso Not IsNt(.Fields("IdDateProroga").Value) Then F_DataProroga = .Fields("IdDateProroga").Value
             .Close()
         End With
 
@@ -704,9 +706,9 @@ c:
 
         sql = sql & vbCrLf & " )"
         sql = sql & vbCrLf & " select "
-        ' Here Id_Progetto still holds whatever it had when the function was called. It is set to
-        ' the main project only after this insert.
-        sql = sql & Id_Progetto & ","
+        ' The main project's own accounts are filed under the main project id, the same id the
+        ' loop below uses. Id_Progetto is set to the main project only after this insert.
+        sql = sql & C_ProgettoPrincipale & ","
         sql = sql & vbCrLf & " IDConto ,"
         sql = sql & vbCrLf & " IDValuta ,"
         sql = sql & vbCrLf & " Numeroconto ,"
@@ -817,10 +819,11 @@ c:
             On Error GoTo salta
             rrcd20.Open(TblInput, cn, adOpenKeyset, adLockPessimistic)
             rrcd20.Close()
+            On Error GoTo errore
             GoTo cariconti
 
 salta:
-            GoTo lavoracariconti
+            Resume lavoracariconti
 
 cariconti:
 
