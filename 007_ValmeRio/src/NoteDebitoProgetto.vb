@@ -50,6 +50,11 @@ Partial Friend Class NoteDebitoProgetto
 	Dim iii As Double
 	Dim ImportoConVirgola As String
 	Dim C_Conto As Double
+	''' <summary>
+	''' Exclusive upper bound on DataTransazione set by Riesegui and also applied by Ridimensiona.
+	''' Until the first Riesegui it is unset and Ridimensiona shows all pending items.
+	''' </summary>
+	Dim DataFiltro As Date
 	Private WithEvents ShowAllLabel As New System.Windows.Forms.ToolStripStatusLabel("Show &All")
 
 	Private Sub Salva_Xls_Fattura()
@@ -223,6 +228,7 @@ Partial Friend Class NoteDebitoProgetto
 		sql = sql & vbCrLf & "  conti.idprogetto =" & Id_Progetto
 		sql = sql & vbCrLf & "  and "
 		sql = sql & vbCrLf & "  (IDNota=0 or IDNota is null)"
+		If DataFiltro <> Nothing Then sql = sql & vbCrLf & "  and DataTransazione < " & StringaData(DataFiltro)
 		sql = sql & vbCrLf & "  order by "
 		sql = sql & vbCrLf & "  progetti.titolobreve,"
 		sql = sql & vbCrLf & "  conti.nomeconto"
@@ -266,6 +272,7 @@ Partial Friend Class NoteDebitoProgetto
 		sql = sql & vbCrLf & "  conti.idprogetto =" & Id_Progetto
 		sql = sql & vbCrLf & "  and "
 		sql = sql & vbCrLf & "  (IDNota=0 or IDNota is null)"
+		If DataFiltro <> Nothing Then sql = sql & vbCrLf & "  and DataTransazione < " & StringaData(DataFiltro)
 		sql = sql & vbCrLf & "  group by "
 		sql = sql & vbCrLf & "  DataTransazione"
 		sql = sql & vbCrLf & "  order by "
@@ -380,6 +387,7 @@ Partial Friend Class NoteDebitoProgetto
 			sql = "delete "
 			sql = sql & vbCrLf & "  from NoteDiDebito where idAutoNumber=" & Id_Riga
 			EseguiSqlComm(sql)
+			Id_Riga = 0
 			Riesegui()
 			Azzera()
 		End If
@@ -411,8 +419,7 @@ Partial Friend Class NoteDebitoProgetto
 		End If
 
 		DateControllo = DataEmissione.Text
-		' The issue date is checked again here, because a date typed as a valid date skips the
-		' checks in DataEmissione_KeyPress.
+		' The issue date is checked again here, right before posting.
 		If ControllaDataNotaDebito(DateControllo) = True Then
 			MsgBox(S_WrongDate, MsgBoxStyle.Exclamation)
 			DataEmissione.Text = LeggiDataNotaDebito(DateControllo)
@@ -564,28 +571,33 @@ Errore_Conversione:
 
 			DataNota = DataEmissione.Text
 
-			' The closing-date, ControllaDate and note-date checks run only when the text needs
-			' FormatData. A text that is already a date enables posting directly.
+			' The closing-date, ControllaDate and note-date checks run on every confirmed date.
+			' FormatData is applied first only when the text is not already a date.
+			Valore_Data = DataNota
 			If IsDate(DataNota) = False Then
-				Valore_Data = DataNota
 				FormatData(Valore_Data, Risultato_Data)
-				DateControllo = CDate(Valore_Data)
-				If DateControllo <= F_DataBilancio() Then
+				If Risultato_Data = False Or IsDate(Valore_Data) = False Then
 					MsgBox(S_WrongDate, MsgBoxStyle.Critical)
 					DataEmissione.Focus()
 					Exit Sub
 				End If
-				If ControllaDate(DateControllo, DateControllo, Id_Progetto, Id_SedeGlobale) = False Then
-					MsgBox(S_WrongDate, MsgBoxStyle.Critical)
-					DataEmissione.Focus()
-					Exit Sub
-				End If
-				If ControllaDataNotaDebito(DateControllo) = True Then
-					MsgBox(S_WrongDate, MsgBoxStyle.Exclamation)
-					DataEmissione.Text = LeggiDataNotaDebito(DateControllo)
-				Else
-					DataEmissione.Text = Valore_Data
-				End If
+			End If
+			DateControllo = CDate(Valore_Data)
+			If DateControllo <= F_DataBilancio() Then
+				MsgBox(S_WrongDate, MsgBoxStyle.Critical)
+				DataEmissione.Focus()
+				Exit Sub
+			End If
+			If ControllaDate(DateControllo, DateControllo, Id_Progetto, Id_SedeGlobale) = False Then
+				MsgBox(S_WrongDate, MsgBoxStyle.Critical)
+				DataEmissione.Focus()
+				Exit Sub
+			End If
+			If ControllaDataNotaDebito(DateControllo) = True Then
+				MsgBox(S_WrongDate, MsgBoxStyle.Exclamation)
+				DataEmissione.Text = LeggiDataNotaDebito(DateControllo)
+			Else
+				DataEmissione.Text = Valore_Data
 			End If
 			Command2.Enabled = True
 			Command2.Focus()
@@ -749,7 +761,9 @@ Errore_Conversione:
 		DataGrid1.ReadOnly = True
 
 		On Error Resume Next
-		' Ridimensiona reloads the grids and reapplies column widths, headers and formats.
+		DataFiltro = DataComodo
+		' Ridimensiona reloads the grids with the same date bound and reapplies column widths,
+		' headers and formats.
 		Ridimensiona()
 	End Sub
 
@@ -777,7 +791,7 @@ Errore_Conversione:
 		End If
 
 		C_Conto = DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("idconto").Value
-		If IsNt(C_Conto) Then
+		If IsNt(C_Conto) = False Then
 			DCBItem.Text = CaricaValoriControlli.CaricaValore("conti", "contoreport + ' ' + nomeconto", "idconto", C_Conto)
 		End If
 		DCBItem.Focus()
@@ -1053,7 +1067,7 @@ Uscita:
 				rrcd4.Fields("dataTransazione").Value = DataEmissione.Text
 				' Only the first 60 characters of the trimmed description are copied into
 				' Description.
-				rrcd4.Fields("Description").Value = Mid(Trim(rrcd0.Fields("descrizione").Value), 1, 60)
+				rrcd4.Fields("Description").Value = Mid(Trim("" & rrcd0.Fields("descrizione").Value), 1, 60)
 				' The reference is "Nota debito " plus the note number, a slash and the year of
 				' the issue date. It is the same on both lines of the pair.
 				rrcd4.Fields("Ref_Nr").Value = "Nota debito " & NrNota & "/" & Year(CDate(DataEmissione.Text))
@@ -1065,33 +1079,31 @@ Uscita:
 
 				' First line, on the counter-account. A positive amount goes to europrelievi. A
 				' negative one is flipped and goes to eurodepositi, for example -150 gives
-				' eurodepositi 150. An amount of zero sets no amount field. Here amounts are
-				' filled only when IdValuta is 1001.
-				If rrcd4.Fields("IdValuta").Value = 1001 Then
-					If rrcd0.Fields("eurodepositi").Value > 0 Then
-						If rrcd0.Fields("IdValuta").Value = 1001 Then
-							rrcd4.Fields("importodepositi").Value = 0
-							rrcd4.Fields("importoprelievi").Value = 0
-							rrcd4.Fields("eurodepositi").Value = 0
-							rrcd4.Fields("europrelievi").Value = rrcd0.Fields("eurodepositi").Value
-						Else
-							rrcd4.Fields("importodepositi").Value = 0
-							rrcd4.Fields("importoprelievi").Value = rrcd0.Fields("eurodepositi").Value
-							rrcd4.Fields("eurodepositi").Value = 0
-							rrcd4.Fields("europrelievi").Value = 0
-						End If
-					ElseIf rrcd0.Fields("eurodepositi").Value < 0 Then
-						If rrcd0.Fields("IdValuta").Value = 1001 Then
-							rrcd4.Fields("importodepositi").Value = 0
-							rrcd4.Fields("importoprelievi").Value = 0
-							rrcd4.Fields("eurodepositi").Value = rrcd0.Fields("eurodepositi").Value * (-1)
-							rrcd4.Fields("europrelievi").Value = 0
-						Else
-							rrcd4.Fields("importodepositi").Value = rrcd0.Fields("eurodepositi").Value * (-1)
-							rrcd4.Fields("importoprelievi").Value = 0
-							rrcd4.Fields("eurodepositi").Value = 0
-							rrcd4.Fields("europrelievi").Value = 0
-						End If
+				' eurodepositi 150. An amount of zero sets no amount field. For IdValuta 1001 the
+				' euro columns are used, otherwise the importo columns.
+				If rrcd0.Fields("eurodepositi").Value > 0 Then
+					If rrcd0.Fields("IdValuta").Value = 1001 Then
+						rrcd4.Fields("importodepositi").Value = 0
+						rrcd4.Fields("importoprelievi").Value = 0
+						rrcd4.Fields("eurodepositi").Value = 0
+						rrcd4.Fields("europrelievi").Value = rrcd0.Fields("eurodepositi").Value
+					Else
+						rrcd4.Fields("importodepositi").Value = 0
+						rrcd4.Fields("importoprelievi").Value = rrcd0.Fields("eurodepositi").Value
+						rrcd4.Fields("eurodepositi").Value = 0
+						rrcd4.Fields("europrelievi").Value = 0
+					End If
+				ElseIf rrcd0.Fields("eurodepositi").Value < 0 Then
+					If rrcd0.Fields("IdValuta").Value = 1001 Then
+						rrcd4.Fields("importodepositi").Value = 0
+						rrcd4.Fields("importoprelievi").Value = 0
+						rrcd4.Fields("eurodepositi").Value = rrcd0.Fields("eurodepositi").Value * (-1)
+						rrcd4.Fields("europrelievi").Value = 0
+					Else
+						rrcd4.Fields("importodepositi").Value = rrcd0.Fields("eurodepositi").Value * (-1)
+						rrcd4.Fields("importoprelievi").Value = 0
+						rrcd4.Fields("eurodepositi").Value = 0
+						rrcd4.Fields("europrelievi").Value = 0
 					End If
 				End If
 
@@ -1127,7 +1139,7 @@ Uscita:
 				'SECONDA = LINEA
 				rrcd4.AddNew()
 				rrcd4.Fields("dataTransazione").Value = DataEmissione.Text
-				rrcd4.Fields("Description").Value = Mid(Trim(rrcd0.Fields("descrizione").Value), 1, 60)
+				rrcd4.Fields("Description").Value = Mid(Trim("" & rrcd0.Fields("descrizione").Value), 1, 60)
 				rrcd4.Fields("Ref_Nr").Value = "Nota debito " & NrNota & "/" & Year(CDate(DataEmissione.Text))
 				rrcd4.Fields("idContatto").Value = 0
 				rrcd4.Fields("idsedecompetenza").Value = C_SedeCompetenza
