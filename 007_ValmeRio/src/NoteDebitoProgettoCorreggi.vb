@@ -792,7 +792,7 @@ Re_Resume:
                 ' counterpart account (idcontocp).
                 rrcd4.Fields("dataTransazione").Value = DataEmissione.Text
                 ' The description is trimmed and cut to its first 60 characters.
-                rrcd4.Fields("Description").Value = Mid(Trim(rrcd0.Fields("descrizione").Value), 1, 60)
+                rrcd4.Fields("Description").Value = Mid(Trim("" & rrcd0.Fields("descrizione").Value), 1, 60)
                 ' The reference is the note number over the issue year. For example, Id_Nota 12 in
                 ' year N gives "Nota debito 12/N".
                 rrcd4.Fields("Ref_Nr").Value = "Nota debito " & Id_Nota & "/" & Year(DataEmissione.Text)
@@ -877,7 +877,7 @@ Re_Resume:
                 ' swapped against the first row, so the pair balances.
                 rrcd4.AddNew()
                 rrcd4.Fields("dataTransazione").Value = DataEmissione.Text
-                rrcd4.Fields("Description").Value = Mid(Trim(rrcd0.Fields("descrizione").Value), 1, 60)
+                rrcd4.Fields("Description").Value = Mid(Trim("" & rrcd0.Fields("descrizione").Value), 1, 60)
                 rrcd4.Fields("Ref_Nr").Value = "Nota debito " & Id_Nota & "/" & Year(DataEmissione.Text)
                 rrcd4.Fields("idContatto").Value = 0
                 rrcd4.Fields("idsedecompetenza").Value = C_SedeCompetenza
