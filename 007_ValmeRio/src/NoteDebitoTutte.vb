@@ -348,28 +348,34 @@ Errore:
             Command2.Enabled = False
             If IsNothing.IsNt(DataEmissione.Text) Then Exit Sub
             DataNota = DataEmissione.Text
-            ' Text that is already a date skips FormatData and the date checks and enables
-            ' Command2 directly. Command2_Click still repeats ControllaDataNotaDebito.
+            ' Text that is already a date skips FormatData only. The date checks run on every
+            ' confirmed date, and Command2_Click still repeats ControllaDataNotaDebito.
+            Valore_Data = DataNota
             If Not IsDate(DataNota) Then
-                Valore_Data = DataNota
                 FormatData(Valore_Data, Risultato_Data)
-                DateControllo = Valore_Data
-
-
-                ' ControllaDate gets the same date as both ends of the range, for the project last
-                ' held in C_Progetto.
-                If Not ControllaDate(DateControllo, DateControllo, C_Progetto, 0) Then
+                If Not Risultato_Data Or Not IsDate(Valore_Data) Then
                     MsgBox(S_WrongDate, MsgBoxStyle.Critical)
                     DataEmissione.Focus()
                     Exit Sub
                 End If
-                If ControllaDataNotaDebito(DateControllo) Then
-                    MsgBox(S_WrongDate(), vbExclamation)
-                    DataEmissione.Text = LeggiDataNotaDebito(DateControllo)
-                End If
-
-                DataEmissione.Text = Valore_Data
             End If
+            DateControllo = Valore_Data
+
+
+            ' ControllaDate gets the same date as both ends of the range, for the project last
+            ' held in C_Progetto.
+            If Not ControllaDate(DateControllo, DateControllo, C_Progetto, 0) Then
+                MsgBox(S_WrongDate, MsgBoxStyle.Critical)
+                DataEmissione.Focus()
+                Exit Sub
+            End If
+            If ControllaDataNotaDebito(DateControllo) Then
+                MsgBox(S_WrongDate(), vbExclamation)
+                DataEmissione.Text = LeggiDataNotaDebito(DateControllo)
+                Exit Sub
+            End If
+
+            DataEmissione.Text = Valore_Data
             Command2.Enabled = True
             Command2.Focus()
         End If
@@ -608,7 +614,7 @@ Errore:
             rrcd4.AddNew()
             rrcd4.Fields("dataTransazione").Value = DataEmissione.Text
             ' Descriptions are trimmed and cut to 60 characters for the posting row.
-            rrcd4.Fields("Description").Value = Mid(Trim(rrcd0.Fields("descrizione").Value), 1, 60)
+            rrcd4.Fields("Description").Value = Mid(Trim("" & rrcd0.Fields("descrizione").Value), 1, 60)
             ' The reference is the note number, a slash, then the year of the issue date. Note 12
             ' gives "Nota debito 12/" followed by that year.
             rrcd4.Fields("Ref_Nr").Value = "Nota debito " & NrNota & "/" & Year(CDate(DataEmissione.Text))
@@ -679,7 +685,7 @@ Errore:
             ' with the first leg the two rows balance.
             rrcd4.AddNew()
             rrcd4.Fields("dataTransazione").Value = DataEmissione.Text
-            rrcd4.Fields("Description").Value = Mid(Trim(rrcd0.Fields("descrizione").Value), 1, 60)
+            rrcd4.Fields("Description").Value = Mid(Trim("" & rrcd0.Fields("descrizione").Value), 1, 60)
             rrcd4.Fields("Ref_Nr").Value = "Nota debito " & NrNota & "/" & Year(CDate(DataEmissione.Text))
             rrcd4.Fields("idContatto").Value = 0
             rrcd4.Fields("idsedecompetenza").Value = C_SedeCompetenza
@@ -808,6 +814,7 @@ Errore:
         If KeyAscii = 13 Or KeyAscii = 9 Then
             eventArgs.Handled = True
 
+            If IsNothing.IsNt(Id_Riga) Then Exit Sub
             sql = "update NoteDiDebito set Descrizione = ? "
             If Not IsNothing.IsNt(Id_Riga) Then
                 sql = sql & " where idautonumber = " & Id_Riga
