@@ -142,8 +142,7 @@ Friend Class NoteDiDebitoModifica
 
 		Id_Nota = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("idnota").Value
 		Nrmov.Text = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("IdNumeroTransazioneRegistrato").Value
-		' These are set before the date check, so they hold the row's values even when the check
-		' fails.
+		' These are set before the date check and are cleared again when the check fails.
 		N_transizione = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("IdNumeroTransazioneRegistrato").Value
 		Sede_Passaggio = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("IdSedeRegistrato").Value
 
@@ -161,12 +160,15 @@ Friend Class NoteDiDebitoModifica
 			Dim Varloc As Double = rrcd4.Fields("idprogettorendiconto").Value
 			Dim esito1 As Boolean = ControllaDate(DataPassaggio, DataDefinitiva, Varloc, Sede_Passaggio)
 
-			' A false result blocks the correction. Command2 is left as it was, and Id_Nota and
-			' Nrmov are cleared.
+			' A false result blocks the correction. Command2 is disabled, and Id_Nota, Nrmov,
+			' N_transizione and Sede_Passaggio are cleared.
 			If Not esito1 Then
 				MsgBox(S_WrongDate(), MsgBoxStyle.Critical)
 				rrcd4.Close()
 				Id_Nota = 0
+				N_transizione = 0
+				Sede_Passaggio = 0
+				Command2.Enabled = False
 				Nrmov.Text = ""
 				Me.Cursor = Cursors.Default
 				Exit Sub
