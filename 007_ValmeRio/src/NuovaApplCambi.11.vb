@@ -67,6 +67,7 @@ Partial Module NuovaApplCambi
         sql = sql & vbCrLf & " And (Correzione=0 Or Correzione Is NULL)"
         sql = sql & vbCrLf & " And (ReportLocked=0 Or ReportLocked Is NULL)"
         sql = sql & vbCrLf & " And DataTransazione > " & StringaData(Fnewdata)
+        sql = sql & vbCrLf & " And DataFattura between " & StringaData(INewData) & " And " & StringaData(NewDataFine)
         'CAMBIO CAMBIO
         sql = sql & vbCrLf & " And Not "
         ' This lookup must stay identical to the one in SET. Rows with no rate, or a rate of zero,
@@ -193,7 +194,6 @@ Partial Module NuovaApplCambi
         sql = sql & vbCrLf & " )"
         sql = sql & vbCrLf & " WHERE (IdValuta > 1001)"
         sql = sql & vbCrLf & "           AND UseDDoc = 1"
-        sql = sql & vbCrLf & "           AND UseDReport = 1 "
         If Not IsNothing.IsNt(C_sede) Then sql = sql & vbCrLf & "  AND IdSedeCompetenza = " & C_sede
         sql = sql & vbCrLf & " And (Definito = 0 Or Definito Is NULL)"
         sql = sql & vbCrLf & " And (Correzione=0 Or Correzione Is NULL)"
