@@ -371,6 +371,10 @@ Partial Module NuovaApplCambi
 
         sql = sql & vbCrLf & " AND DataTransazione > " & StringaData(Id_DataBilancio)
 
+        If IsNt(C_sede) = False Then
+            sql = sql & vbCrLf & "  AND IdSedeCompetenza = " & C_sede
+        End If
+
         cn.Execute(sql)
 
         ' This runs after rounding, so same-currency rows keep the precision of ImportoDepositi
