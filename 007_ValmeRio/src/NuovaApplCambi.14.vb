@@ -695,6 +695,7 @@ Partial Module NuovaApplCambi
         sql &= vbCrLf & " AND IdValuta = CambiaDirettoReport" & NomePc & ".idValuta "
         sql &= vbCrLf & " AND Inizio <= CambiaDirettoReport" & NomePc & ".Inizio "
         sql &= vbCrLf & " AND Fine >= CambiaDirettoReport" & NomePc & ".Fine)> 1 "
+        cn.Execute(sql)
         ' Leaving here keeps normal completion out of the error handler below.
         Exit Sub
 ' The message is shown and the failing SQL is saved before moving on. Resume Next then continues
