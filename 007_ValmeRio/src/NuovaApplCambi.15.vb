@@ -8,10 +8,10 @@ Partial Module NuovaApplCambi
         ' Ends each pre-2014 period one day earlier where another period of the same currency
         ' starts on its end date; single-day periods (Inizio = Fine) stay unchanged.
         sql = " UPDATE CambiUn set Fine = Fine -1"
-        sql = sql & vbCrLf & " WHERE EXists(SELECT Inizio FROM CambiUn "
-        sql = sql & vbCrLf & " where IsoValuta = CambiUn.IsoValuta "
-        sql = sql & vbCrLf & " AND NOT ID = CambiUn.ID"
-        sql = sql & vbCrLf & " And Inizio = CambiUn.Fine)"
+        sql = sql & vbCrLf & " WHERE EXists(SELECT CU.Inizio FROM CambiUn CU "
+        sql = sql & vbCrLf & " where CU.IsoValuta = CambiUn.IsoValuta "
+        sql = sql & vbCrLf & " AND NOT CU.ID = CambiUn.ID"
+        sql = sql & vbCrLf & " And CU.Inizio = CambiUn.Fine)"
         sql = sql & vbCrLf & " And Not Inizio=Fine"
         sql = sql & vbCrLf & " And Inizio <" & StringaData("01/01/2014")
 
