@@ -92,8 +92,8 @@ Partial Module NuovaApplCambi
         Dim rqy As ADODB.Recordset
         Dim rqy1 As ADODB.Recordset
         Dim appFine As Date
-        ' Missing bounds come from the project's start and extension dates. Without a project, the
-        ' start is F_DataEsercizio and the end is the latest DataFattura, which also replaces a
+        ' Missing bounds come from the project's start and extension dates. Without a project, a
+        ' missing start is F_DataEsercizio and the end is the latest DataFattura, which also replaces a
         ' given end if it is later.
         If IsNt(Inizio) Or IsNt(Fine) Then
             If Not IsNt(C_Progetto) Then
@@ -119,7 +119,7 @@ Partial Module NuovaApplCambi
                 rqy.Close()
                 rqy = Nothing
             Else
-                Inizio = F_DataEsercizio()
+                If IsNt(Inizio) Then Inizio = F_DataEsercizio()
                 sql = " Select   MAX(DataFattura) As Fine from " & NomeContabilità & ""
                 rqy1 = rrcd3
                 rqy1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
@@ -168,10 +168,10 @@ Partial Module NuovaApplCambi
         If Not IsDate(Inizio) Then Exit Sub
         If Not IsDate(Fine) Then Exit Sub
 
-        ' Rate rows are matched with Inizio BETWEEN the period bounds, so the start is moved back
+        ' Rate rows are matched with Inizio BETWEEN the period bounds, so the rate start is moved back
         ' to the 1st of its month. A period starting on the 17th still picks up the rate row that
         ' starts on the 1st of that month.
-        Inizio = DateSerial(Year(Inizio), Month(Inizio), 1)
+        Dim InizioCambi As Date = DateSerial(Year(Inizio), Month(Inizio), 1)
 
         ' When a project is given, only that project's rows (plus its union) are cleared.
         ' Otherwise the whole workstation table is emptied before the insert.
@@ -225,7 +225,7 @@ Partial Module NuovaApplCambi
             sql = sql & vbCrLf & " INNER JOIN  valute AS V ON CIE.IsoValuta = V.Descrizione "
             sql = sql & vbCrLf & " INNER JOIN  " & NomeContabilità & " AS P ON V.Id = P.IdValuta"
             sql = sql & vbCrLf & "  where ("
-            sql = sql & " CIE.inizio between " & StringaData(Inizio) & " and " & StringaData(Fine)
+            sql = sql & " CIE.inizio between " & StringaData(InizioCambi) & " and " & StringaData(Fine)
             sql = sql & vbCrLf & " ) "
             ' Rate rows starting on the 31st are never copied.
             sql = sql & vbCrLf & " and Not ( Day(CIE.inizio) = 31)"
@@ -337,7 +337,7 @@ Partial Module NuovaApplCambi
             sql = sql & vbCrLf & ")"
             sql = sql & vbCrLf & " AND  (CIE.IdValutaReport =1001  )"
             sql = sql & vbCrLf & " And ("
-            sql = sql & " CIE.inizio between " & StringaData(Inizio) & " And " & StringaData(Fine)
+            sql = sql & " CIE.inizio between " & StringaData(InizioCambi) & " And " & StringaData(Fine)
             sql = sql & vbCrLf & " ) "
             sql = sql & vbCrLf & " And Not EXISTS ( Select Inizio from CambiaDiretto" & NomePc & " CD"
             sql = sql & vbCrLf & " WHERE IdProgetto = CIE.IdProgetto"
