@@ -80,19 +80,19 @@ Partial Module NuovaApplCambi
         ' project's entries can push MyData back, and the latest ones push DataFine forward.
         ' Caller-supplied bounds are never narrowed.
         If Not rrcd3.EOF Then
-            MinData = rrcd3.Fields("MinDataBil").Value
+            MinData = If(IsDBNull(rrcd3.Fields("MinDataBil").Value), MyData, rrcd3.Fields("MinDataBil").Value)
             If MinData < MyData Then MyData = MinData
-            MinData = rrcd3.Fields("MinDataReport").Value
+            MinData = If(IsDBNull(rrcd3.Fields("MinDataReport").Value), MyData, rrcd3.Fields("MinDataReport").Value)
             If MinData < MyData Then MyData = MinData
-            MinData = rrcd3.Fields("MinDataDoc").Value
+            MinData = If(IsDBNull(rrcd3.Fields("MinDataDoc").Value), MyData, rrcd3.Fields("MinDataDoc").Value)
             If MinData < MyData Then MyData = MinData
-            MinData = rrcd3.Fields("MinDataDoc").Value
+            MinData = If(IsDBNull(rrcd3.Fields("MinDataDoc").Value), MyData, rrcd3.Fields("MinDataDoc").Value)
             If MinData < MyData Then MyData = MinData
-            MinData = rrcd3.Fields("DataBil").Value
+            MinData = If(IsDBNull(rrcd3.Fields("DataBil").Value), DataFine, rrcd3.Fields("DataBil").Value)
             If MinData > DataFine Then DataFine = MinData
-            MinData = rrcd3.Fields("DataReport").Value
+            MinData = If(IsDBNull(rrcd3.Fields("DataReport").Value), DataFine, rrcd3.Fields("DataReport").Value)
             If MinData > DataFine Then DataFine = MinData
-            MinData = rrcd3.Fields("DataDoc").Value
+            MinData = If(IsDBNull(rrcd3.Fields("DataDoc").Value), DataFine, rrcd3.Fields("DataDoc").Value)
             If MinData > DataFine Then DataFine = MinData
         End If
         rrcd3.Close()
@@ -421,7 +421,7 @@ Partial Module NuovaApplCambi
                 cn.Execute(sql)
             End If
             ' TassoBase takes the same source's rate of the reporting currency for the same
-            ' month. Modes 1 and 2 match it by ISO code, modes 3 and 4 by id. The NOT ... IS
+            ' month. Modes 1 and 2 match it by ISO code, modes 3, 4 and 6 by id. The NOT ... IS
             ' NULL guard leaves TassoBase at 0, rather than null, in months without a target
             ' rate.
             If IdDest <> 1001 And (QualeUsoD = 1 Or QualeUsoD = 2 Or QualeUsoD = 3 Or QualeUsoD = 4 Or QualeUsoD = 6) Then
@@ -453,7 +453,7 @@ Partial Module NuovaApplCambi
 
                     sql = sql & vbCrLf & " AND IsoValuta= " & "CambiaDiretto" & NomePc & ".IsoValutaR"
                 Else
-                    If QualeUsoD = 3 Or QualeUsoD = 4 Then
+                    If QualeUsoD = 3 Or QualeUsoD = 4 Or QualeUsoD = 6 Then
                         sql = sql & vbCrLf & " AND IdValuta= " & "CambiaDiretto" & NomePc & ".IdValutaR"
                     End If
                 End If
@@ -492,7 +492,7 @@ Partial Module NuovaApplCambi
 
                     sql = sql & vbCrLf & " AND IsoValuta= " & "CambiaDiretto" & NomePc & ".IsoValutaR"
                 Else
-                    If QualeUsoD = 3 Or QualeUsoD = 4 Then
+                    If QualeUsoD = 3 Or QualeUsoD = 4 Or QualeUsoD = 6 Then
                         sql = sql & vbCrLf & " AND IdValuta= " & "CambiaDiretto" & NomePc & ".IdValutaR"
                     End If
                 End If
@@ -542,7 +542,7 @@ Partial Module NuovaApplCambi
 
                     sql = sql & vbCrLf & " AND IsoValuta= " & "CambiaDiretto" & NomePc & ".IsoValutaR"
                 Else
-                    If QualeUsoD = 3 Or QualeUsoD = 4 Then
+                    If QualeUsoD = 3 Or QualeUsoD = 4 Or QualeUsoD = 6 Then
                         sql = sql & vbCrLf & " AND IdValuta= " & "CambiaDiretto" & NomePc & ".IdValutaR"
                     End If
                 End If
@@ -581,7 +581,7 @@ Partial Module NuovaApplCambi
 
                     sql = sql & vbCrLf & " AND IsoValuta= " & "CambiaDiretto" & NomePc & ".IsoValutaR"
                 Else
-                    If QualeUsoD = 3 Or QualeUsoD = 4 Then
+                    If QualeUsoD = 3 Or QualeUsoD = 4 Or QualeUsoD = 6 Then
                         sql = sql & vbCrLf & " AND IdValuta= " & "CambiaDiretto" & NomePc & ".IdValutaR"
                     End If
                 End If
@@ -704,12 +704,12 @@ Partial Module NuovaApplCambi
             sql = sql & vbCrLf & "  , 'USD' AS Expr1"
             sql = sql & vbCrLf & "  , CIE.IsoValuta"
             sql = sql & vbCrLf & "  , (SELECT Id FROM Valute where Descrizione like 'usd')"
-            sql = sql & vbCrLf & "  , 1033 AS Expr2"
+            sql = sql & vbCrLf & "  , " & IdDest & " AS Expr2"
             sql = sql & vbCrLf & "  , CIE.Tasso"
             sql = sql & vbCrLf & "  , 0 AS Expr3"
             sql = sql & vbCrLf & "  , 1"
             sql = sql & vbCrLf & "  FROM   CambiUN   AS CIE  "
-            sql = sql & vbCrLf & "  INNER JOIN Partitadoppia P ON P.IdValuta = (SELECT Id FROM Valute V WHERE V.Descrizione LIKE 'Usd')"
+            sql = sql & vbCrLf & "  INNER JOIN " & NomeContabilità & " P ON P.IdValuta = (SELECT Id FROM Valute V WHERE V.Descrizione LIKE 'Usd')"
             sql = sql & vbCrLf & " where ("
             sql = sql & " CIE.inizio between " & StringaData(MyData) & " and " & StringaData(DataFine)
             sql = sql & ") "
