@@ -56,11 +56,11 @@ Partial Module NuovaApplCambi
 
             ' A null or zero TassoBase is set to 1 before any rate is divided by it, so
             ' Tasso/TassoBase and TassoBase/Tasso never divide by null or zero on the base side.
-            ' This covers only rate rows of C_Progetto whose Inizio is in the period.
+            ' This covers only rate rows of C_Progetto whose dates overlap the period.
             sql = " UPDATE CambiaDiretto" & NomePc & " SET TassoBase =1"
             sql = sql & vbCrLf & " WHERE IdProgetto =" & C_Progetto
             sql = sql & vbCrLf & " AND ("
-            sql = sql & vbCrLf & " inizio between " & StringaData(InizioP) & " and " & StringaData(FineP)
+            sql = sql & vbCrLf & " inizio <= " & StringaData(FineP) & " and fine >= " & StringaData(InizioP)
             sql = sql & vbCrLf & " ) "
             sql = sql & vbCrLf & " AND (TassoBase IS NULL or TassoBase=0)"
             cn.Execute(sql)
@@ -165,9 +165,9 @@ Partial Module NuovaApplCambi
             ' Dividi keep the Tasso/TassoBase value from the first pass.
             sql = " UPDATE " & NomeContabilità & ""
             sql = sql & vbCrLf & " Set TassoCambio = "
-            ' This subquery has no Max, so exactly one matching rate row is expected for each
-            ' entry and date.
-            sql = sql & vbCrLf & " (Select TassoBase/ Tasso" & " From CambiaDiretto" & NomePc
+            ' Min picks one value when several rate rows overlap, the inverse of the row that
+            ' Max picks in the first pass.
+            sql = sql & vbCrLf & " (Select Min(TassoBase/ Tasso)" & " From CambiaDiretto" & NomePc
 
             If DataFat Then
                 sql = sql & vbCrLf & " where Inizio <= " & NomeContabilità & ".DataFattura"
@@ -187,7 +187,7 @@ Partial Module NuovaApplCambi
             sql = sql & vbCrLf & " AND (Dividi=0 OR Dividi IS NULL)"
             sql = sql & vbCrLf & " )"
             sql = sql & vbCrLf & " WHERE  NOT"
-            sql = sql & vbCrLf & " (Select TassoBase/Tasso " & " From CambiaDiretto" & NomePc
+            sql = sql & vbCrLf & " (Select Min(TassoBase/Tasso) " & " From CambiaDiretto" & NomePc
             If DataFat Then
                 sql = sql & vbCrLf & " where Inizio <= " & NomeContabilità & ".DataFattura"
                 sql = sql & vbCrLf & " And Fine >= " & NomeContabilità & ".DataFattura"
@@ -207,7 +207,7 @@ Partial Module NuovaApplCambi
             sql = sql & vbCrLf & " )"
             sql = sql & vbCrLf & " IS NULL"
             sql = sql & vbCrLf & " AND NOT "
-            sql = sql & vbCrLf & " (Select TassoBase/Tasso " & " From CambiaDiretto" & NomePc
+            sql = sql & vbCrLf & " (Select Min(TassoBase/Tasso) " & " From CambiaDiretto" & NomePc
             If DataFat Then
                 sql = sql & vbCrLf & " where Inizio <= " & NomeContabilità & ".DataFattura"
                 sql = sql & vbCrLf & " And Fine >= " & NomeContabilità & ".DataFattura"
