@@ -9,7 +9,9 @@ Partial Module NuovaApplCambi
         ' All direct-rate rows of the project are dropped and rebuilt, so Tasso values stored
         ' earlier are reset to 0.
         sql = " Delete FROM  CambiDiretti "
-        sql = sql & vbCrLf & " Where (idProgetto= " & C_Progetto & ")"
+        sql = sql & vbCrLf & " Where (idProgetto= " & C_Progetto
+        If S_Unione = True Then sql = sql & Stringa_UnioneIDProg
+        sql = sql & vbCrLf & ")"
         cn.Execute(sql)
 
         sql = " INSERT INTO CambiDiretti "
@@ -129,7 +131,7 @@ Partial Module NuovaApplCambi
 
         If S_Unione = True Then sql = sql & Stringa_Unione
 
-        sql = sql & vbCrLf & ")) <Fine"
+        sql = sql & vbCrLf & ")) IS NULL"
         sql = sql & vbCrLf & " AND Fine IS NULL"
 
         cn.Execute(sql)
@@ -224,8 +226,6 @@ ERRORI:
         Else
             sql = sql & vbCrLf & "                   and IdValutaReport = " & C_Valuta
         End If
-
-        sql = sql & vbCrLf & "                   and IdValutaReport = PR.IdValutaReport  "
 
         sql = sql & vbCrLf & "                   and IdProgetto = DR.ID AND IdValuta = VL.Id )"
 
