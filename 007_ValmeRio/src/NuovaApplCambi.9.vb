@@ -60,10 +60,10 @@ Partial Module NuovaApplCambi
         If IsDate(InizioP) Then Inizio = CDate(InizioP)
         If IsDate(FineP) Then Fine = CDate(FineP)
 
-        If Not IsDate(Inizio) Then
+        If Not IsDate(InizioP) Then
             Exit Sub
         Else
-            If Not IsDate(Fine) Then Exit Sub
+            If Not IsDate(FineP) Then Exit Sub
         End If
         ' The start is moved back to the first of its month, so that monthly rows starting on day
         ' 1 fall inside BETWEEN. For example, the 15th of March becomes the 1st of March.
@@ -93,7 +93,7 @@ Partial Module NuovaApplCambi
 
         'ORA CARICO IL CAMBIO DIRETTO MANUALE
         'A)SU VALUTE NON EURO 
-        If QualeUsoD >= 1 And QualeUsoD <= 4 Then
+        If QualeUsoD = 1 Or QualeUsoD = 2 Or QualeUsoD = 5 Then
             sql = " INSERT INTO  CambiaDiretto" & NomePc 'PEr una Prova
             sql += vbCrLf & "            (IdProgetto"
             sql += vbCrLf & "            ,IdSede"
@@ -575,7 +575,7 @@ Partial Module NuovaApplCambi
         sql += vbCrLf & " where Inizio <= " & NomeContabilità & ".DataFattura"
         sql += vbCrLf & " And Fine >= " & NomeContabilità & ".DataFattura"
         sql += vbCrLf & " AND IdProgetto = " & NomeContabilità & ".IdProgettoRendiconto"
-        sql += vbCrLf & " AND (IdSede = " & NomeContabilità & ".IdSedeCompetenza OR IdSede = " & NomeContabilità & ".IdSedeamm)"
+        sql += vbCrLf & " AND (IdSede = " & NomeContabilità & ".IdSedeCompetenza)"
         sql += vbCrLf & " AND IdValuta = " & NomeContabilità & ".IdValuta"
         sql += vbCrLf & " AND IdValutaR = " & IdDest
         sql += vbCrLf & " )"
