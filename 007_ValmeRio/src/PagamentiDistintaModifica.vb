@@ -205,9 +205,10 @@ Friend Class PagamentiDistintaModifica
 Command1_Click_Error: 
 
         MsgBox(Err().Description)
-        ' Shows the error and carries on with the next statement, so later steps still run after a
-        ' failed one.
-        Resume Next
+        ' Shows the error and stops, so the batch rows are not deleted after a failed step.
+        If rrcd1.State <> ObjectStateEnum.adStateClosed Then rrcd1.Close()
+        ProgressBar1.Visible = False
+        Exit Sub
     End Sub
     Private Sub Command2_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command2.Click
         If AB_EmettiPagamenti = False Then
@@ -292,9 +293,8 @@ Command1_Click_Error:
 
         sql = "update FornitoriEmettiPagamenti   set Sepa = 0"
         sql = sql & vbNewLine & "Where   NOT EXISTS (Select idStato From Stati where Sepa = 1 and IdStato=FornitoriEmettiPagamenti.IdStato)  "
-        ' Under SQL null logic, a row with null IdValuta whose state is marked SEPA matches
-        ' neither update and keeps its old flag; a null IdStato always gets 0.
-        sql = sql & vbNewLine & "OR NOT IdValuta = 1001  "
+        ' A row with null IdValuta or a null IdStato gets 0.
+        sql = sql & vbNewLine & "OR IdValuta IS NULL OR NOT IdValuta = 1001  "
 
         cn.Execute(sql)
 
@@ -307,7 +307,7 @@ Command1_Click_Error:
 
         sql = "update FornitoriPreparaPagamentiManServer set Sepa = 0"
         sql = sql & vbNewLine & "Where   NOT EXISTS (Select idStato From Stati where Sepa = 1 and IdStato=FornitoriPreparaPagamentiManServer.IdStato)  "
-        sql = sql & vbNewLine & "OR NOT IdValuta = 1001  "
+        sql = sql & vbNewLine & "OR IdValuta IS NULL OR NOT IdValuta = 1001  "
 
         cn.Execute(sql)
 
@@ -320,7 +320,7 @@ Command1_Click_Error:
 
         sql = "update PagamentiDistintaDefinitiva   set Sepa = 0"
         sql = sql & vbNewLine & "WHERE (NOT EXISTS (Select idStato From Stati where Sepa = 1 and IdStato=PagamentiDistintaDefinitiva.IdStato)  "
-        sql = sql & vbNewLine & "OR NOT IdValuta = 1001 ) "
+        sql = sql & vbNewLine & "OR IdValuta IS NULL OR NOT IdValuta = 1001 ) "
 
         cn.Execute(sql)
 
