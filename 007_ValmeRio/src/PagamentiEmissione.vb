@@ -533,18 +533,19 @@ Friend Class PagamentiEmissione
 		CheckEstero.CheckState = System.Windows.Forms.CheckState.Unchecked
 		On Error Resume Next
 		' Rows this workstation put into its own batch table earlier are unblocked again, so they
-		' show up in the lists once more. This runs after the block on issued rows above, so a row
-		' found in both tables ends up unblocked. Errors are ignored because the table may not
+		' show up in the lists once more. A row also flagged Emetti = 1 in the issued table above
+		' stays blocked. Errors are ignored because the table may not
 		' exist yet for this workstation.
 		sql = "update fornitoripagamenti set bloccata = 0 where Exists (SELECT IdScadenziario from FornitoriPreparaPagamenti" & NomePc
 		sql = sql & vbCrLf & " where  IdScadenziario = fornitoripagamenti.Id) "
+		sql = sql & vbCrLf & " and not Exists (SELECT IdScadenziario from FornitoriEmettiPagamenti where IdScadenziario = fornitoripagamenti.id and Emetti =1) "
 		cn.Execute(sql)
 		Ridimensiona()
 
 		Variabili.Ripeti = False
 
 		On Error Resume Next
-		DataGrid2.Rows(DataGrid2.Rows.Count).Selected = True
+		DataGrid2.Rows(DataGrid2.Rows.Count - 1).Selected = True
 
 		CalcolaTotale()
 		CaricaConti()
@@ -969,6 +970,7 @@ Friend Class PagamentiEmissione
 			eventArgs.Handled = True
 			' Err is cleared first, so only an error from the conversion below decides whether
 			' focus moves on to Command2.
+			On Error Resume Next
 			Err.Clear()
 
 			If IsNt(ImportoEmissione.Text) = False Then
@@ -1248,9 +1250,10 @@ Friend Class PagamentiEmissione
 		On Error Resume Next
 		' Releases the rows held by this workstation's previous batch. It must run before the DROP
 		' because it reads the old table. Errors are ignored so a missing table on first use does
-		' not stop the rebuild.
+		' not stop the rebuild. A row flagged Emetti = 1 in the issued table stays blocked.
 		sql = "update fornitoripagamenti set bloccata = 0 where Exists (SELECT IdScadenziario from FornitoriPreparaPagamenti" & NomePc
 		sql = sql & vbCrLf & " where  IdScadenziario = fornitoripagamenti.Id) "
+		sql = sql & vbCrLf & " and not Exists (SELECT IdScadenziario from FornitoriEmettiPagamenti where IdScadenziario = fornitoripagamenti.id and Emetti =1) "
 		cn.Execute(sql)
 
 		sql = " DROP TABLE FornitoriPreparaPagamenti" & NomePc
