@@ -108,8 +108,7 @@ Friend Class PagamentiEmissione1
         ' A row is flagged Sepa = 1 only when its IdValuta is 1001 and its IdStato is a country
         ' with Stati.Sepa = 1. Every other row gets 0. The same rule is applied to four tables.
         ' For FornitoriEmettiPagamenti and PagamentiDistintaDefinitiva it covers all their rows,
-        ' not just this batch. A row with NULL IdValuta and a SEPA country matches neither
-        ' statement, so it keeps its old flag.
+        ' not just this batch. A row with NULL IdValuta gets 0 too.
         sql = "update FornitoriEmettiPagamenti   set Sepa = 1"
         sql = sql & vbCrLf & "Where IdValuta = 1001  "
         sql = sql & vbCrLf & "AND EXIsts " _
@@ -120,7 +119,7 @@ Friend Class PagamentiEmissione1
         sql = sql & vbCrLf & "Where   " _
             & "NOT EXISTS " _
             & "(Select idStato From Stati where Sepa = 1 and IdStato=FornitoriEmettiPagamenti.IdStato)  "
-        sql = sql & vbCrLf & "OR NOT IdValuta = 1001  "
+        sql = sql & vbCrLf & "OR IdValuta IS NULL OR NOT IdValuta = 1001  "
 
         cn.Execute(sql)
 
@@ -133,7 +132,7 @@ Friend Class PagamentiEmissione1
         sql = "update FornitoriPreparaPagamenti" & NomePc & " set Sepa = 0"
         sql = sql & vbCrLf & "Where   " _
             & "NOT EXISTS (Select idStato From Stati where Sepa = 1 and IdStato=FornitoriPreparaPagamenti" & NomePc & ".IdStato)  "
-        sql = sql & vbCrLf & "OR NOT IdValuta = 1001  "
+        sql = sql & vbCrLf & "OR IdValuta IS NULL OR NOT IdValuta = 1001  "
         cn.Execute(sql)
 
         sql = "update PagamentiDistintaDefinitiva   set Sepa = 1"
@@ -145,7 +144,7 @@ Friend Class PagamentiEmissione1
         sql = "update PagamentiDistintaDefinitiva   set Sepa = 0"
         sql = sql & vbCrLf & "WHERE (NOT EXISTS " _
             & "(Select idStato From Stati where Sepa = 1 and IdStato=PagamentiDistintaDefinitiva.IdStato)  "
-        sql = sql & vbCrLf & "OR NOT IdValuta = 1001 ) "
+        sql = sql & vbCrLf & "OR IdValuta IS NULL OR NOT IdValuta = 1001 ) "
         cn.Execute(sql)
 
 
@@ -157,7 +156,7 @@ Friend Class PagamentiEmissione1
         sql = "update FornitoriPreparaPagamentiManServer set Sepa = 0"
         sql = sql & vbCrLf & "Where   " _
             & "NOT EXISTS (Select idStato From Stati where Sepa = 1 and IdStato=FornitoriPreparaPagamentiManServer.IdStato)  "
-        sql = sql & vbCrLf & "OR NOT IdValuta = 1001  "
+        sql = sql & vbCrLf & "OR IdValuta IS NULL OR NOT IdValuta = 1001  "
         cn.Execute(sql)
 
         Ridimensiona()
@@ -196,12 +195,13 @@ Friend Class PagamentiEmissione1
         Dim ProgettoCorrente As Double
         Dim SedeCorrente As Double
         Dim DataappoggioSql As Date
+        Dim Copiata As Boolean
 
         If IsNt(Id_banca) Then Exit Sub
 
         If IsNt(Data.Text) Then Exit Sub
         If IsNt(ImportoEmissione.Text) Then Exit Sub
-        If ImportoEmissione.Text < 0 Then Exit Sub
+        If Not IsNumeric(ImportoEmissione.Text) OrElse ImportoEmissione.Text < 0 Then Exit Sub
 
         If Not IsDate(Data.Text) Then Exit Sub
 
@@ -247,7 +247,7 @@ Friend Class PagamentiEmissione1
                 'inserisco il numero di pagamento
                 'PROBLEMA DEL NUMERO DI PAGAMENTO
                 'BISOGNA VEDERE SE CAMBIANO anche il conto corrente e l'istituto
-                NumeroPagamento = .Fields("NumeroPagamento").Value
+                If IsNt(FornitoreCorrente) Then NumeroPagamento = .Fields("NumeroPagamento").Value
                 If IsNt(FornitoreCorrente) Then
                     If IsNt(NumeroPagamento) Then NumeroPagamento = F_NumeroPagamento()
                     FornitoreCorrente = .Fields("IdFornitore").Value
@@ -442,6 +442,7 @@ Friend Class PagamentiEmissione1
             sql += vbCrLf & " AND NOT Sepa =1     "
         End If
         cn.Execute(sql)
+        Copiata = True
 
         sql = "update fornitoripagamenti set bloccata = 1 where Exists (SELECT IdScadenziario from FornitoriEmettiPagamenti"
         sql = sql & vbCrLf & " where  IdScadenziario = fornitoripagamenti.Id and Emetti = 1) "
@@ -453,8 +454,8 @@ Friend Class PagamentiEmissione1
 
         'qui debbo riportare le informazioni necessarioe alla stampa del bonifico
         sql = "update fornitoripagamenti set NumeroDistinta = " & NumeroDistinta
-        sql = sql & vbCrLf & "where Exists (SELECT IdScadenziario from FornitoriPreparaPagamenti" & NomePc & " where  IdScadenziario = fornitoripagamenti.Id and Emetti = 1) "
-        ' Marked rows get the batch number in fornitoripagamenti whatever their Sepa value.
+        sql = sql & vbCrLf & "where Exists (SELECT IdScadenziario from FornitoriEmettiPagamenti where  IdScadenziario = fornitoripagamenti.Id and NumeroDistinta = " & NumeroDistinta & ") "
+        ' Only the rows copied into this batch get the batch number in fornitoripagamenti.
         cn.Execute(sql)
 
         sql = "UPDATE   FornitoriEmettiPagamenti set  IdValuta = (Select IdValuta From Banchesedi where IdConto = FornitoriEmettiPagamenti.idBanca)"
@@ -529,13 +530,17 @@ Friend Class PagamentiEmissione1
         ProgressBar1.Visible = False
         Me.Close()
         Exit Sub
-' Errors here go to Resume Next, so a failed step does not stop the batch: the later updates, the
-' print and the DROP TABLE still run. The handler shows the message and saves the failing SQL
-' first.
+' A step that fails before the rows are copied into FornitoriEmettiPagamenti stops the batch: the
+' later updates, the print and the DROP TABLE do not run, and the working table stays in place.
+' Once they are copied the batch exists, so a failed step is skipped and the rest still runs (a
+' second issue of the same working table would copy them again). The handler shows the message
+' and saves the failing SQL first.
 ErrGestione:
         MsgBox(Err.Description)
         SalvaInTxtComando(sql)
-        Resume Next
+        If Copiata Then Resume Next
+        ProgressBar1.Visible = False
+        Exit Sub
 
     End Sub
     ''' <summary>
