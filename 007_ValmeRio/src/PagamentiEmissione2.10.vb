@@ -51,19 +51,19 @@ Partial Class PagamentiEmissione2
                             sql = "update FornitoriEmettiPagamenti   set Sepa = 0"
                             sql = sql & vbCrLf & "Where IdFornitore = " & C_ContattoAnagr
                             sql = sql & vbCrLf & "And (NOT EXISTS (Select idStato From Stati where Sepa = 1 and IdStato=FornitoriEmettiPagamenti.IdStato)  "
-                            sql = sql & vbCrLf & "OR NOT IdValuta = 1001 ) "
+                            sql = sql & vbCrLf & "OR IdValuta IS NULL OR NOT IdValuta = 1001 ) "
                             cn.Execute(sql)
 
                             sql = "update PagamentiDistintaDefinitiva   set Sepa = 1"
                             sql = sql & vbCrLf & "Where IdValuta = 1001  "
                             sql = sql & vbCrLf & "And  IdFornitore = " & C_ContattoAnagr
-                            sql = sql & vbCrLf & "AND EXIsts (Select idStato From Stati where Sepa = 1 and IdStato=FornitoriPreparaPagamenti.IdStato)  "
+                            sql = sql & vbCrLf & "AND EXIsts (Select idStato From Stati where Sepa = 1 and IdStato=PagamentiDistintaDefinitiva.IdStato)  "
                             cn.Execute(sql)
 
                             sql = "update PagamentiDistintaDefinitiva   set Sepa = 0"
                             sql = sql & vbCrLf & "Where IdFornitore = " & C_ContattoAnagr
-                            sql = sql & vbCrLf & "And (NOT EXISTS (Select idStato From Stati where Sepa = 1 and IdStato=FornitoriPreparaPagamenti.IdStato)  "
-                            sql = sql & vbCrLf & "OR NOT IdValuta = 1001 ) "
+                            sql = sql & vbCrLf & "And (NOT EXISTS (Select idStato From Stati where Sepa = 1 and IdStato=PagamentiDistintaDefinitiva.IdStato)  "
+                            sql = sql & vbCrLf & "OR IdValuta IS NULL OR NOT IdValuta = 1001 ) "
                             cn.Execute(sql)
 
                         End If
@@ -120,7 +120,7 @@ errori:
 
         On Error Resume Next
 
-        SalvaValore = DataGrid3.Rows(PosDgv1).Cells(NomeCellaAnagr).Value
+        SalvaValore = DataGrid3.Rows(PosDgv3).Cells(NomeCellaAnagr).Value
         C_ContattoAnagr = DataGrid3.Rows(DataGrid3.CurrentRow.Index).Cells("idContatto").Value
 
 
@@ -174,7 +174,7 @@ errori:
 
         On Error Resume Next
 
-        SalvaValore = DataGrid3.Rows(PosDgv1).Cells(NomeCellaAnagr).Value
+        SalvaValore = DataGrid3.Rows(PosDgv3).Cells(NomeCellaAnagr).Value
         C_ContattoAnagr = DataGrid3.Rows(DataGrid3.CurrentRow.Index).Cells("idContatto").Value
 
 
@@ -358,9 +358,9 @@ errori:
 
         Dim NumTel As Double
 
-        ' The numeric round trip drops leading zeros, e.g. "01234" becomes "1234". ABI and CAB are
-        ' then passed to FormatStrLZero with width 5 and "0".
-        If IsNumeric(S1) Then
+        ' The numeric round trip is skipped for text starting with zero, e.g. "01234" stays. ABI and
+        ' CAB are then passed to FormatStrLZero with width 5 and "0".
+        If IsNumeric(S1) AndAlso Microsoft.VisualBasic.Left(S1, 1) <> "0" Then
             NumTel = S1
             S1 = NumTel
         End If
@@ -399,7 +399,7 @@ errori:
         If NomeCellaAnagr = "CCORRENTE" Then
             S = Trim(S1)
         End If
-        If NomeCellaAnagr = "cin" Then
+        If NomeCellaAnagr = "CIN" Then
             S = Trim(Microsoft.VisualBasic.Left(S1, 3))
         End If
         If NomeCellaAnagr = "Iban" Then
