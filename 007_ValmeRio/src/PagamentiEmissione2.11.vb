@@ -16,6 +16,7 @@ Partial Friend Class PagamentiEmissione2
 		Dim ImportoBonificoDistinta As Decimal
 		Dim IdentificativoCBI As String
 		Dim EnteCredCBI As String
+		Dim Registrati As Boolean
 
 		' Nothing happens without an amount to issue or a bank account.
 		If IsNt(ImportoEmissione.Text) Then Exit Sub
@@ -56,6 +57,7 @@ Partial Friend Class PagamentiEmissione2
 		Else
 			sql = sql & vbCrLf & " AND Sepa = 0 "
 		End If
+		sql = sql & vbCrLf & " AND   (ImportoPagamento-ImportoRitenuta) > 0 "
 
 		rrcdPag.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 		If rrcdPag.EOF Then
@@ -120,6 +122,7 @@ Partial Friend Class PagamentiEmissione2
 		Dim ImportoPagamento As Decimal
 		Dim IdFornitore As Double
 
+		Registrati = True
 		Do While Not rrcdPag.EOF
 
 
@@ -158,7 +161,7 @@ Partial Friend Class PagamentiEmissione2
 					Else
 						' With no invoice number or date, the notes are cut or padded to exactly
 						' 24 characters.
-						Stringa = Trim(rrcdPag.Fields("Note").Value)
+						If IsDBNull(rrcdPag.Fields("Note").Value) Then Stringa = "" Else Stringa = Trim(rrcdPag.Fields("Note").Value)
 						Dim A As Integer
 						A = Len(Stringa)
 
@@ -219,13 +222,20 @@ Partial Friend Class PagamentiEmissione2
 		MsgBox("Num. Reg. da " & NrInizio & " a " & NrNrFine)
 
 
-		' Marks every Emetti=1 row of the batch, with no Sepa or amount filter, unlike the query
+		' Marks the Emetti=1 rows of the batch, with the same Sepa and amount filters as the query
 		' that fed the file.
 		sql = "UPDATE PagamentiDistintaDefinitiva SET Presentata = 1"
 		sql = sql & vbCrLf & " WHERE        "
 		'10-12-2016
 		sql = sql & vbCrLf & " NumeroDistinta =  " & Id_Distinta
 		sql = sql & vbCrLf & " AND   Emetti =1 "
+		If P_Sepa = True Then
+			sql = sql & vbCrLf & " AND Sepa = 1 "
+			sql = sql & vbCrLf & " AND PagInEuro = 1 "
+		Else
+			sql = sql & vbCrLf & " AND Sepa = 0 "
+		End If
+		sql = sql & vbCrLf & " AND   (ImportoPagamento-ImportoRitenuta) > 0 "
 		cn.Execute(sql)
 
 		sql = "UPDATE FornitoriEmettiPagamenti SET Presentata = 1"
@@ -233,6 +243,11 @@ Partial Friend Class PagamentiEmissione2
 		'10-12-2016
 		sql = sql & vbCrLf & " NumeroDistinta =  " & Id_Distinta
 		sql = sql & vbCrLf & " AND Emetti=1        "
+		sql = sql & vbCrLf & " AND EXISTS (Select PDD.IdFornitore from PagamentiDistintaDefinitiva PDD "
+		sql = sql & vbCrLf & " WHERE PDD.NumeroDistintaOR = FornitoriEmettiPagamenti.NumeroDistinta"
+		sql = sql & vbCrLf & " AND PDD.IdFornitore = FornitoriEmettiPagamenti.IdFornitore"
+		sql = sql & vbCrLf & " AND PDD.IdProgettoRendiconto = FornitoriEmettiPagamenti.IdProgettoRendiconto"
+		sql = sql & vbCrLf & " AND PDD.Presentata = 1) "
 		cn.Execute(sql)
 		'24/07/2019
 		sql = " INSERT INTO FornitoriRatePagamenti ("
@@ -332,7 +347,7 @@ Partial Friend Class PagamentiEmissione2
 		sql = sql & vbCrLf & " AND idDebito =FornitoriPagamenti.idDebito) "
 		sql = sql & vbCrLf & " IS NULL"
 		sql = sql & vbCrLf & " AND ImportoPagato < ImportoPagamento "
-		sql = sql & vbCrLf & " AND Presentata = 0 "
+		sql = sql & vbCrLf & " AND Presentata = 1 "
 		sql = sql & vbCrLf & " AND Bloccata= 1 "
 		sql = sql & vbCrLf & " AND NumeroDistinta =  " & Id_Distinta
 		cn.Execute(sql)
@@ -400,7 +415,7 @@ Partial Friend Class PagamentiEmissione2
 		' Emetti is cleared here, so this must stay after every statement above that filters
 		' FornitoriEmettiPagamenti on Emetti=1; moved earlier, those statements would match
 		' nothing.
-		sql = "UPDATE FornitoriEmettiPagamenti SET Presentata= 1, Emetti =0, Pagato= 1 WHERE Emetti = 1 AND NumeroDistinta =  " & Id_Distinta
+		sql = "UPDATE FornitoriEmettiPagamenti SET Presentata= 1, Emetti =0, Pagato= 1 WHERE Emetti = 1 AND Presentata = 1 AND NumeroDistinta =  " & Id_Distinta
 		cn.Execute(sql)
 
 
@@ -419,13 +434,18 @@ Partial Friend Class PagamentiEmissione2
 
 		Exit Sub
 
-' Shows the error, saves the failing SQL text, then Resume Next carries on with the next
-' statement. A failed step does not stop the steps after it.
+' Shows the error and saves the failing SQL text. Before the loop that posts the payments, a
+' failed step stops the steps after it; from the loop on the next statement runs.
 ContabilizzaErr:
 		MsgBox(Err.Description)
 
 		Call SalvaInTxtComando(sql)
-		Resume Next
+		' Once the loop that posts the payments has started, the rest still runs, so the rows posted
+		' are marked presented and paid and not issued again in a later batch.
+		If Registrati Then Resume Next
+		ChiudiTesto(C_str)
+		If rrcdPag.State <> ObjectStateEnum.adStateClosed Then rrcdPag.Close()
+		Exit Sub
 
 	End Sub
 End Class
