@@ -29,9 +29,10 @@ Partial Friend Class PagamentiEmissione2
         cn.Execute(sql)
 
         ' The header total is net of withholding and uses the same filters as the payment query,
-        ' but without its "> 0" condition.
+        ' including its "> 0" condition.
         sql = "Select   Sum(ImportoPagamento-ImportoRitenuta) FROM PagamentiDistintaDefinitiva  "
         sql = sql & vbCrLf & " Where numerodistinta = " & Id_Distinta
+        sql = sql & vbCrLf & " AND   (ImportoPagamento-ImportoRitenuta) > 0 "
         sql = sql & vbCrLf & " AND   Emetti =1 "
         sql = sql & vbCrLf & " AND   Presentata =0 "
         If P_Sepa = True Then
@@ -127,7 +128,7 @@ Partial Friend Class PagamentiEmissione2
                     Else
                         ' With no invoice number and no invoice date, the notes are used, cut to
                         ' 24 characters.
-                        Stringa = Trim(rrcdPag.Fields("Note").Value)
+                        If IsDBNull(rrcdPag.Fields("Note").Value) Then Stringa = "" Else Stringa = Trim(rrcdPag.Fields("Note").Value)
                         Dim Lunghezza As Integer
                         Lunghezza = Len(Stringa)
                         If Lunghezza > 24 Then
@@ -172,13 +173,15 @@ Partial Friend Class PagamentiEmissione2
 
         ChiudiTesto(C_str)
         Exit Sub
-' Shows the error and saves the last SQL text, then Resume Next carries on from the statement
-' after the failing one.
+' Shows the error and saves the last SQL text, then closes the recordset if open and stops
+' the emission.
 GestioneErrori:
         MsgBox(Err.Description)
         SalvaInTxtComando(sql)
-
-        Resume Next
+        ' The file opened by ApriTesto is closed, so the next emission can open it again.
+        ChiudiTesto(C_str)
+        If rrcdPag.State = ADODB.ObjectStateEnum.adStateOpen Then rrcdPag.Close()
+        Exit Sub
 
     End Sub
 End Class
