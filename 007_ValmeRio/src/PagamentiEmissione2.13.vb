@@ -41,6 +41,7 @@ Partial Friend Class PagamentiEmissione2
 		' header total will not match the rows written.
 		sql = "Select   Sum(ImportoPagamento-ImportoRitenuta) FROM PagamentiDistintaDefinitiva  "
 		sql = sql & vbCrLf & " Where numerodistinta = " & Id_Distinta
+		sql = sql & vbCrLf & " AND   (ImportoPagamento-ImportoRitenuta) > 0 "
 		sql = sql & vbCrLf & " AND   Emetti =1 "
 		sql = sql & vbCrLf & " AND   Presentata =0 "
 		If P_Sepa = True Then
@@ -137,7 +138,7 @@ Partial Friend Class PagamentiEmissione2
 				If Not IsNt(rrcdPag.Fields("MaxNumFatt").Value) Then
                     Stringa = Trim(rrcdPag.Fields("MaxNumFatt").Value)
                     Dim xlen As Integer = Len(Stringa)
-                    Stringa = Stringa & Space(24 - xlen)
+                    Stringa = Microsoft.VisualBasic.Left(Stringa & Space(Math.Max(0, 24 - xlen)), 24)
                     NumeroFattura = Stringa
                     NumeroFattura = FillR(NumeroFattura, 24)
                     ' Invoice text: the number padded to 24 characters, then day, month and
@@ -349,7 +350,7 @@ Partial Friend Class PagamentiEmissione2
 		sql = sql & vbCrLf & " AND idDebito =FornitoriPagamenti.idDebito) "
 		sql = sql & vbCrLf & " IS NULL"
 		sql = sql & vbCrLf & " AND ImportoPagato < ImportoPagamento "
-		sql = sql & vbCrLf & " AND Presentata = 0 "
+		sql = sql & vbCrLf & " AND  Presentata= 1 "
 		sql = sql & vbCrLf & " AND Bloccata= 1 "
 		sql = sql & vbCrLf & " AND NumeroDistinta =  " & Id_Distinta
 		
