@@ -155,7 +155,7 @@ Partial Friend Class PagamentiEmissione2
 
                     If Not IsNt(rrcdPag.Fields("MaxNumFatt").Value) Then
 
-                        Stringa = Trim(rrcdPag.Fields("MaxNumFatt").Value)
+                        Stringa = Strings.Left(Trim(rrcdPag.Fields("MaxNumFatt").Value), 24)
                         L = Len(Stringa)
                         Stringa = Stringa & Space(24 - L)
                         NumeroFattura = Stringa
