@@ -121,7 +121,7 @@ Etk:
 
         ProgressBar1.Visible = False
         'incremetare il numero della distinta
-        On Error Resume Next
+        On Error GoTo ErroreNumerazione
         sql = " SELECT "
         sql = sql & vbNewLine & " *"
         sql = sql & vbNewLine & " From FornitoriEmettiPagamenti As PED "
@@ -138,7 +138,7 @@ Etk:
             Id_Distinta = F_NumeroDistintaPagamento()
             'sposto i pagamenti non presentati sulla nuova distinta
             sql = " UPDATE "
-            sql = sql & vbNewLine & "  PagamentiEmettiPagamenti Set NumeroDistinta= " & Id_Distinta
+            sql = sql & vbNewLine & "  FornitoriEmettiPagamenti Set NumeroDistinta= " & Id_Distinta
             sql = sql & vbNewLine & "   WHERE  NumeroDistinta =" & DistintaPrecedente
             sql = sql & vbNewLine & " AND   Pagato = 0 "
             sql = sql & vbNewLine & " AND   Presentata = 0 "
@@ -153,6 +153,9 @@ Etk:
 Errore:
         MsgBox(Err.Description)
         Resume Etk
+ErroreNumerazione:
+        MsgBox(Err.Description)
+        Exit Sub
     End Sub
     Private Sub DataGrid2_DataError(sender As Object, e As DataGridViewDataErrorEventArgs) Handles DataGrid2.DataError
         Dim displayErrorDialog As String = e.ToString
