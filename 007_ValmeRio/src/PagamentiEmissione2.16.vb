@@ -57,7 +57,7 @@ Partial Friend Class PagamentiEmissione2
         X = Replace(X, vbCrLf, "")
 
         If CampoOrd = "CCorrente" Then
-            X = Microsoft.VisualBasic.Left(c, 12)
+            X = Microsoft.VisualBasic.Left(X, 12)
         End If
         If CampoOrd = "Iban" Then
             X = Microsoft.VisualBasic.Left(X, 50)
