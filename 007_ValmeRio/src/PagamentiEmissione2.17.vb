@@ -41,6 +41,7 @@ Partial Friend Class PagamentiEmissione2
 		Dim IvaVal As Decimal
 		Dim EuroVal As Decimal
 		Dim ImportoVal As Decimal
+		Dim InTrans As Boolean
 		On Error GoTo Errore
 		
 		' Id_SedeGlobale feeds the reference and the idsede and IdSedeAmm of every row, so it must
@@ -102,7 +103,10 @@ Partial Friend Class PagamentiEmissione2
 		End If
 		
 		' This recordset is opened only to append rows with AddNew. Every row of one payment goes
-		' through it, and it is closed before the counters are updated.
+		' through it, and it is closed before the counters are updated. The rows are written in one
+		' transaction, so a failing row leaves none of them.
+		cn.BeginTrans()
+		InTrans = True
 		rrcd4.Open("select * from partitadoppia where idtransazione =0", cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 		
 		rrcd4.AddNew()
@@ -122,7 +126,7 @@ Partial Friend Class PagamentiEmissione2
 		ValutaIso = F_ValutaIso(F_ValutaReport(nrInvestimento))
 		ValutaStringa = StringaValuta(rrcdPag.Fields("IdValuta").Value)
 		' The rate is taken at the date in TextBox2, not at DataPresentazione. If TextBox2 does
-		' not hold a date, CDate raises, and after Resume Next the rate stays 0.
+		' not hold a date, CDate raises and no row is written.
 		tmpTassoRendiconto = F_TassoRendiconto(ValutaStringa, CDate(TextBox2.Text), nrInvestimento)
 		' Not binds only to the comparison, so this reads (Manuale <> 1) Or (PrimoConto =
 		' SecondoConto). That case writes a single supplier row. A manual entry that names two
@@ -321,11 +325,11 @@ Partial Friend Class PagamentiEmissione2
 			rrcd4.Fields("NrPr").Value = ""
 			rrcd4.Fields("Quantita").Value = 0
 			rrcd4.Fields("IdProgettoAdmin").Value = 0
-			' The euro columns stay 0 on this row; only importoprelievi carries ImportoEuro.
+			' This row credits the gross amounts: ImportoVal in importoprelievi, ImportoEuro in europrelievi.
 			rrcd4.Fields("importodepositi").Value = 0
-			rrcd4.Fields("importoprelievi").Value = ImportoEuro
+			rrcd4.Fields("importoprelievi").Value = ImportoVal
 			rrcd4.Fields("eurodepositi").Value = 0
-			rrcd4.Fields("europrelievi").Value = 0
+			rrcd4.Fields("europrelievi").Value = ImportoEuro
 			
 			If rrcd4.Fields("IdValuta").Value = 1001 Then
 				rrcd4.Fields("importodepositi").Value = 0
@@ -432,7 +436,9 @@ Partial Friend Class PagamentiEmissione2
 		rrcd4.Update()
 		
 		rrcd4.Close()
-		' This runs after the recordset is closed, once every row for iii has been attempted.
+		cn.CommitTrans()
+		InTrans = False
+		' This runs after the recordset is closed, once every row for iii has been written.
 		Call P_AggiornaLoco(iii, Id_SedeGlobale)
 		Cursor = System.Windows.Forms.Cursors.Default
 		Exit Sub
@@ -441,8 +447,14 @@ Errore:
 		MsgBox(Err.Description)
 		SalvaInTxtComando(sql)
 		
-		' Resume Next continues at the statement after the one that failed, so later AddNew and
-		' Update calls still run after an error has been shown.
-		Resume Next
+		' After an error has been shown, the rows already written for iii are rolled back, no
+		' further row is written and the counters are not updated.
+		If rrcd4.State = ObjectStateEnum.adStateOpen Then
+			If rrcd4.EditMode <> EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
+			rrcd4.Close()
+		End If
+		If InTrans Then cn.RollbackTrans()
+		Cursor = System.Windows.Forms.Cursors.Default
+		Exit Sub
 	End Sub
 End Class
