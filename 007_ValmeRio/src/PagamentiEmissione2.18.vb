@@ -15,7 +15,7 @@ Partial Friend Class PagamentiEmissione2
 
     ''' <summary>
     ''' Posts the withheld tax as one debit row and one credit row sharing transaction number dr.
-    ''' Any error shows a message and execution resumes at the next statement.
+    ''' Any error shows a message and the rows of the pair are not posted.
     ''' </summary>
     Private Sub LggRegistraRitenuta()
         On Error GoTo InsRit
@@ -23,6 +23,7 @@ Partial Friend Class PagamentiEmissione2
         Dim dr As Long
         Dim i As Double
         Dim idc As Double
+        Dim InTrans As Boolean
         ' The global site id is written into both rows, so it is loaded first if not set yet.
         If IsNothing.IsNt(Identificasede.Id_SedeGlobale) Then
             IdSedeGlobal()
@@ -71,6 +72,8 @@ Partial Friend Class PagamentiEmissione2
         ss = ImportoRitenutaVal()
 
         'DARE MS
+        drc.cn.BeginTrans()
+        InTrans = True
         drc.rrcd4.Open("select * from partitadoppia where idtransazione =0", drc.cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         drc.rrcd4.AddNew()
         drc.rrcd4("dataTransazione").Value = drc.rrcdPag("DataPresentazione").Value
@@ -274,6 +277,8 @@ Partial Friend Class PagamentiEmissione2
         drc.rrcd4.Update()
 
         drc.rrcd4.Close()
+        drc.cn.CommitTrans()
+        InTrans = False
 
         P_AggiornaLoco(dr, Identificasede.Id_SedeGlobale)
 
@@ -284,7 +289,12 @@ Partial Friend Class PagamentiEmissione2
 InsRit:
         MsgBox(Err.Description)
         drc.SalvaInTxtComando(sql)
-        Resume Next
+        If drc.rrcd4.State <> ObjectStateEnum.adStateClosed Then
+            If drc.rrcd4.EditMode <> EditModeEnum.adEditNone Then drc.rrcd4.CancelUpdate()
+            drc.rrcd4.Close()
+        End If
+        If InTrans Then drc.cn.RollbackTrans()
+        Me.Cursor = Cursors.Default
     End Sub
 
 
@@ -328,19 +338,18 @@ InsRit:
         sql = sql & vbCrLf & " GROUP BY "
         sql = sql & vbCrLf & " C.idcontatto "
         sql = sql & vbCrLf & ", C.NomeSocietà"
-        ' Unlike the Saldo column, this test has no NULL case. A supplier with no paid instalments
-        ' or no ledger rows yields NULL, the <>0 test is not true, and that supplier is not
-        ' returned.
+        ' A supplier with no paid instalments or no ledger rows counts those sums as zero, so the
+        ' <>0 test still returns it when the balances differ.
         sql = sql & vbCrLf & " having "
-        sql = sql & vbCrLf & " (SELECT     SUM(EUROPRELIEVI-EURODEPOSITI) AS Expr1"
+        sql = sql & vbCrLf & " ISNULL((SELECT     SUM(EUROPRELIEVI-EURODEPOSITI) AS Expr1"
         sql = sql & vbCrLf & "               FROM   PartitaDoppia As PD"
         sql = sql & vbCrLf & "               Where (idcontatto = C.idcontatto) "
-        sql = sql & vbCrLf & "               ) -"
+        sql = sql & vbCrLf & "               ),0) -"
         sql = sql & vbCrLf & " (SUM(D.ImportoPagamento)-"
-        sql = sql & vbCrLf & " (SELECT     SUM(ImportoPagato) AS Expr1"
+        sql = sql & vbCrLf & " ISNULL((SELECT     SUM(ImportoPagato) AS Expr1"
         sql = sql & vbCrLf & "               FROM   fornitoriratepagamenti AS P"
         sql = sql & vbCrLf & "               Where (IdFornitore = C.idcontatto) "
-        sql = sql & vbCrLf & "               )) <>0"
+        sql = sql & vbCrLf & "               ),0)) <>0"
         sql = sql & vbCrLf & " ORDER BY "
         sql = sql & vbCrLf & " C.NomeSocietà"
 
