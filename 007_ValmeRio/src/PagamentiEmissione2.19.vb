@@ -88,6 +88,11 @@ Partial Friend Class PagamentiEmissione2
 
         Elenco.Clear()
         Elenco.Load(Command03.ExecuteReader())
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description, MsgBoxStyle.OkOnly)
+            Cs_close(cs, Command03)
+            Exit Sub
+        End If
         Command03.Dispose()
         DataGridCVS.InitializeLifetimeService()
         Dim source1 As New BindingSource(Elenco, Nothing)
@@ -433,7 +438,6 @@ errSql1:
         AggiornaTassoCambio()
 
         StampaDistinta(Id_Distinta)
-        ProgressBar1.Visible = True
 
 CercaSalva:
 
@@ -462,7 +466,7 @@ CercaSalva:
 
 
         Dim PercorsoDistinta As String = dirSelected & "\" & StringaDistinta
-
+        ProgressBar1.Visible = True
         EmissioneTemp(PercorsoDistinta)
         ProgressBar1.Visible = False
 
