@@ -43,11 +43,10 @@ Partial Friend Class PagamentiEmissione2
         VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & "AND EXIsts (Select idStato From Stati where Sepa = 1 and IdStato=FornitoriEmettiPagamenti.IdStato)  "
         cn.Execute(VariabiliComuni.sql)
 
-        ' Complement of the previous update. A row whose IdValuta is NULL matches neither
-        ' condition, so it keeps whatever flag it had before.
+        ' Complement of the previous update. A row whose IdValuta is NULL is cleared as well.
         VariabiliComuni.sql = "update FornitoriEmettiPagamenti   set Sepa = 0"
         VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & "Where   NOT EXISTS (Select idStato From Stati where Sepa = 1 and IdStato=FornitoriEmettiPagamenti.IdStato)  "
-        VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & "OR NOT IdValuta = 1001  "
+        VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & "OR IdValuta IS NULL OR NOT IdValuta = 1001  "
         cn.Execute(VariabiliComuni.sql)
 
         ' Same two-step flagging as above, applied to confirmed payments.
@@ -57,10 +56,10 @@ Partial Friend Class PagamentiEmissione2
         cn.Execute(VariabiliComuni.sql)
 
         ' Parentheses keep both alternatives together under the WHERE. A row with a NULL IdValuta
-        ' is left unchanged here too.
+        ' is cleared here too.
         VariabiliComuni.sql = "update PagamentiDistintaDefinitiva   set Sepa = 0"
         VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & "WHERE (NOT EXISTS (Select idStato From Stati where Sepa = 1 and IdStato=PagamentiDistintaDefinitiva.IdStato)  "
-        VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & "OR NOT IdValuta = 1001 ) "
+        VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & "OR IdValuta IS NULL OR NOT IdValuta = 1001 ) "
         cn.Execute(VariabiliComuni.sql)
 
 
