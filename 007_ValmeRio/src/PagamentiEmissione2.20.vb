@@ -150,8 +150,9 @@ Partial Friend Class PagamentiEmissione2
         Dim Campo As String = DataGridCVS.Columns(e.ColumnIndex).Name
         Dim ColInd As Integer = e.ColumnIndex
         Dim ValoreAppoggio As String = ""
-        If IsDBNull(DataGridCVS.Rows(PosDgvCvs).Cells(Campo).Value) = False Then ValoreAppoggio = DataGridCVS.Rows(PosDgvCvs).Cells(Campo).Value
-        ValoreAppoggio = DataGridCVS.Rows(PosDgvCvs).Cells(Campo).Value
+        If IsDBNull(DataGridCVS.Rows(PosDgvCvs).Cells(Campo).Value) = False Then
+            ValoreAppoggio = DataGridCVS.Rows(PosDgvCvs).Cells(Campo).Value
+        End If
         ValoreAppoggio = Trim(ValoreAppoggio)
         ValoreAppoggio = Replace(ValoreAppoggio, vbCrLf, "")
         ' Empty after trimming and newline removal, so the previous value is restored and nothing
@@ -244,7 +245,7 @@ Partial Friend Class PagamentiEmissione2
             End If
             With rrcd0
 
-                sql = "select  " & "IdNazionaleStato" & " From stati where  " & "IdNazionaleStato" & "  like '" & Replace(ValoreAppoggio, "'", "''") & "'"
+                sql = "select  " & "IdNazionaleStato" & " From stati where  " & "IdNazionaleStato" & "  = '" & Replace(ValoreAppoggio, "'", "''") & "'"
 
                 .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
@@ -354,6 +355,11 @@ DoError:
         DataGridCVS.Rows(PosDgvCvs).Cells(ColInd).Value = SalvaValore
         SalvaValore = ""
         VariabiliComuni.N_riga = 0
+        On Error Resume Next
+        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
     End Sub
 
     Private Sub DataGrid4_CellMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles DataGrid4.CellMouseClick
