@@ -74,7 +74,7 @@ Partial Class PagamentiEmissione2
             If NomeCampo = "MaxNumFatt" Then RIGA_DIVISIONALE = Microsoft.VisualBasic.Left(RIGA_DIVISIONALE, 15)
             If NomeCampo = "ImportoRitenuta" Then
                 Dim importoPagamento As Decimal = DataGrid4.Rows(PosDgv4).Cells("ImportoPagamento").Value
-                Dim PercRitenuta As Decimal = DataGrid4.Rows(PosDgv4).Cells(NomeCampo).Value / 100
+                Dim PercRitenuta As Decimal = DataGrid4.Rows(PosDgv4).Cells(NomeCampo).Value
                 If importoPagamento < PercRitenuta Or importoPagamento = PercRitenuta Then
                     DataGrid4.Rows(PosDgv4).Cells(NomeCampo).Value = SalvaValore
                     SalvaValore = ""
@@ -133,6 +133,7 @@ Partial Class PagamentiEmissione2
             End If
             If NomeCampo = "MaxNumFatt" Then
                 RIGA_DIVISIONALE = Microsoft.VisualBasic.Left(RIGA_DIVISIONALE, 15)
+                cn.BeginTrans()
                 On Error GoTo L3
                 sql = "Select  " & NomeCampo & " from PagamentiDistintaDefinitiva"
                 sql = sql & vbCrLf & " where  IdAutonumber=" & DataGrid4.Rows(PosDgv4).Cells("IdAutonumber").Value
@@ -150,6 +151,7 @@ Partial Class PagamentiEmissione2
                     rrcd1.MoveNext()
                 Loop
                 rrcd1.Close()
+                cn.CommitTrans()
 
                 SalvaValore = ""
                 Exit Sub
@@ -271,7 +273,14 @@ Partial Class PagamentiEmissione2
             Exit Sub
 L3:
             MsgBox(Err.Description)
-            Resume Next
+            If rrcd1.State <> ObjectStateEnum.adStateClosed Then
+                If rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+                rrcd1.Close()
+            End If
+            cn.RollbackTrans()
+            DataGrid4.Rows(PosDgv4).Cells(NomeCampo).Value = SalvaValore
+            SalvaValore = ""
+            Exit Sub
         End If
     End Sub
 End Class
