@@ -129,8 +129,8 @@ Partial Friend Class PagamentiEmissione2
 		sql = sql & vbCrLf & " , FEP.Estero"
 		sql = sql & vbCrLf & " , FEP.Sepa"
 		
-		' Only errors from here on reach Errore. Resume Next then carries on with the following
-		' statement.
+		' Only errors from here on reach Errore. It shows the message, closes the recordset if
+		' open and leaves the sub.
 		On Error GoTo Errore
 		With rrcd0
 			.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
@@ -220,7 +220,7 @@ Partial Friend Class PagamentiEmissione2
 		Exit Sub
 Errore: 
 		MsgBox(Err.Description)
-		Resume Next
+		If rrcd0.State = ADODB.ObjectStateEnum.adStateOpen Then rrcd0.Close()
 	End Sub
 	
 	
