@@ -155,9 +155,13 @@ GGG:
                 sql = "Select  " & A1 & " from Contatti"
                 sql = sql & vbCrLf & " where  IdContatto=" & DataGrid1.Rows(PosDgv1).Cells("IdFornitore").Value
                 .Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
-                .Fields(0).Value = A
-                .Update()
-                .Close()
+                Try
+                    .Fields(0).Value = A
+                    .Update()
+                Finally
+                    If Not .EOF AndAlso .EditMode <> EditModeEnum.adEditNone Then .CancelUpdate()
+                    .Close()
+                End Try
             End With
         End If
         ''''' Aggiorniamo Il Conto 
@@ -167,9 +171,13 @@ GGG:
             ' change updates every row of that supplier in this batch.
             sql = sql & vbCrLf & " where  IdAutonumber=" & DataGrid1.Rows(PosDgv1).Cells("IdAutonumber").Value
             .Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
-            .Fields(0).Value = A
-            .Update()
-            .Close()
+            Try
+                .Fields(0).Value = A
+                .Update()
+            Finally
+                If Not .EOF AndAlso .EditMode <> EditModeEnum.adEditNone Then .CancelUpdate()
+                .Close()
+            End Try
         End With
         Ridimensiona()
         SalvaValore = ""
