@@ -59,9 +59,10 @@ Partial Class PagamentiEmissione2
         sql = sql & vbCrLf & " INNER JOIN tipoanagrafica T ON  T.IdTipoAnagrafica = C.id  "
         sql = sql & vbCrLf & " INNER JOIN contatti CO  ON CO.IdTipoAnagrafica = T.IdTipoAnagrafica"
         sql = sql & vbCrLf & " where CO.IdContatto = FornitoriEmettiPagamenti.IdFornitore )"
-        ' This update has no batch filter, so it touches every row in the table. Rows whose
+        ' This update is limited to this batch's rows. Rows whose
         ' IdContoRF is NULL rather than 0 are not matched.
         sql = sql & vbCrLf & " WHERE IdContoRF  =0"
+        sql = sql & vbCrLf & " and numerodistinta = " & Id_Distinta
         sql = sql & vbCrLf & " AND NOT(Select C.idIrpef  "
         sql = sql & vbCrLf & " FROM  TipoAnagraficaCPartite C  "
         sql = sql & vbCrLf & " INNER JOIN tipoanagrafica T ON  T.IdTipoAnagrafica = C.id  "
@@ -363,8 +364,8 @@ Partial Class PagamentiEmissione2
         cn.Execute(sql)
 
 
-        ' CDate raises an error for text it cannot read. The handler then shows it and continues
-        ' with the next statement.
+        ' CDate raises an error for text it cannot read. The handler then shows it and stops
+        ' the remaining steps.
         sql = "Update PagamentiDistintaDefinitiva set DataValuta = " & StringaData(CDate(TextBox1.Text))
 
         sql = sql & vbCrLf & " WHERE  NumeroDistinta  =  " & Id_Distinta
@@ -414,8 +415,8 @@ Partial Class PagamentiEmissione2
 Errore:
         MsgBox(Err.Description)
         SalvaInTxtComando(sql)
-        ' After an error, execution continues with the statement after the failing one, so every
-        ' later step still runs, possibly on half-updated rows.
-        Resume Next
+        ' After an error, the remaining steps are skipped so none of them runs on
+        ' half-updated rows.
+        Exit Sub
     End Sub
 End Class
