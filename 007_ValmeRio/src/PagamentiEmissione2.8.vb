@@ -144,8 +144,8 @@ Partial Class PagamentiEmissione2
         DataGrid2.Columns(23).Width = 220
 
         With DataGrid2
-            ' Hides everything from Note (24) onwards, including all the Id columns.
-            For i = 24 To .Columns.Count - 1
+            ' Hides everything after Note (24), including all the Id columns.
+            For i = 25 To .Columns.Count - 1
                 .Columns(i).Visible = False
             Next i
         End With
@@ -307,10 +307,9 @@ Partial Class PagamentiEmissione2
     ''' </summary>
     Private Sub Ridimensiona()
 
-        ' Stays active for the whole method. A failing update, query or column index is skipped
-        ' and the next statement runs, so RidimensionaAnagr and RidimensionaCsv are still called
-        ' at the end.
-        On Error Resume Next
+        ' A failing update, query or column index shows the error and jumps to the selection
+        ' restore below, so RidimensionaAnagr and RidimensionaCsv are still called at the end.
+        On Error GoTo ErrRidimensiona
 
         ' The placeholders are written before the SELECT below so that the grid already shows
         ' them. Only states with USEIban = 1 get the IBAN placeholder; all other matched states
@@ -482,6 +481,7 @@ Partial Class PagamentiEmissione2
 
         ' With no rows or a saved position past the last row, the failing statement is skipped and
         ' selection restore simply stops taking effect.
+RipristinoSelezione:
         On Error Resume Next
         DataGrid1.Rows(0).Selected = False
         If Not IsNt(PosDgv1) Then
@@ -494,6 +494,10 @@ Partial Class PagamentiEmissione2
 
         RidimensionaAnagr()
         RidimensionaCsv()
+        Exit Sub
+ErrRidimensiona:
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation)
+        Resume RipristinoSelezione
     End Sub
 
     ''' <summary>
