@@ -143,6 +143,7 @@ Partial Class PagamentiEmissione2
         DataGrid3.Columns("Banca").Width = 120
         DataGrid3.Columns("Sportello").Width = 120
         DataGrid3.Columns("Intestatario").Width = 200
+        AddComboStati()
         ' Errors are ignored from here, so an empty grid or a saved row position beyond the new
         ' row count does not raise.
         On Error Resume Next
@@ -158,7 +159,6 @@ Partial Class PagamentiEmissione2
 
         End If
 
-        AddComboStati()
         Exit Sub
 
 L0:
@@ -328,10 +328,10 @@ L0:
         DataGrid4.Columns(25).Width = 120       'P.TitoloBreve
         DataGrid4.Columns(26).Width = 280       'DF.Description
 
-        ' Everything from index 27 on is hidden: Note and the Id fields, which stay in the table
-        ' but not on screen.
+        ' Everything after Note (27) is hidden: the Id fields, which stay in the table but not on
+        ' screen.
         With DataGrid4
-            For i = 27 To .Columns.Count - 1
+            For i = 28 To .Columns.Count - 1
                 .Columns(i).Visible = False
             Next
         End With
@@ -527,6 +527,8 @@ L0:
             ' Display index 7 places the combo just after the Stato text column (index 6) without
             ' changing its index in Columns.
             DataGrid3.Columns("CStato").DisplayIndex = 7
+            ' Hidden from the first load too; clicking Stato shows it (DataGrid3_CellClick).
+            DataGrid3.Columns("CStato").Visible = False
 
             FillCella()
             Exit Sub
@@ -538,7 +540,7 @@ L0:
     End Sub
 
     ''' <summary>
-    ''' The Stato text of each row is copied into its DescStato cell. Rows with a null Stato are
+    ''' The Stato text of each row is matched to its IDStato in its CStato cell. Rows with a null Stato are
     ''' left as they are.
     ''' </summary>
     Private Sub FillCella()
@@ -559,9 +561,10 @@ L0:
             If IsNt(DataGrid3.Rows(i).Cells("Stato").Value) = False Then
                 Stringa = DataGrid3.Rows(i).Cells("Stato").Value
 
-                ' If DescStato is not a combo cell, the cast fails and Resume Next skips that row.
-                Dim Cell3 As DataGridViewComboBoxCell = Riga.Cells("DescStato")
-                Cell3.Value = Stringa
+                ' If CStato is not a combo cell, the cast fails and Resume Next skips that row.
+                Dim Cell3 As DataGridViewComboBoxCell = Riga.Cells("CStato")
+                Dim Trovate() As DataRow = CType(colDonor.DataSource, DataTable).Select("DescStato = '" & Replace(Stringa, "'", "''") & "'")
+                If Trovate.Length > 0 Then Cell3.Value = Trovate(0)("IDStato")
             End If
 
             DataGrid3.Rows(i).Selected = False
