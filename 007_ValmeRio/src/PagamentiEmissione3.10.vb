@@ -30,14 +30,16 @@ Partial Class PagamentiEmissione3
         Dim Val As Double
 
 
-        If IsNumeric(Valore) Then
+        Dim Numerico As Boolean = IsNumeric(Valore) AndAlso DataGrid2.Columns(PosColonna).ValueType IsNot GetType(String)
+
+        If Numerico Then
 
             Val = Valore
-            Valore = Val
+            Valore = Val.ToString(System.Globalization.CultureInfo.InvariantCulture)
 
         End If
 
-        If IsNumeric(Valore) Then
+        If Numerico Then
 
             sql = "UPDATE  FornitoriPreparaPagamentiManServer SET " & Colonna & "=" & Valore
             sql = sql & vbCrLf & " where  IdBanca=" & DataGrid2.Rows(PosDgv2).Cells("IdBanca").Value
@@ -75,7 +77,7 @@ Partial Class PagamentiEmissione3
             Dim dataok As Boolean
             Val_Data = Valore
             Formatta_data(Val_Data, dataok)
-            If dataok = False And Not IsNt(SalvaValore) Then
+            If dataok = False Then
 
                 DataGrid2.Rows(PosDgv2).Cells(PosColonna).Value = SalvaValore
                 PosStart2 = DataGrid2.FirstDisplayedScrollingRowIndex
