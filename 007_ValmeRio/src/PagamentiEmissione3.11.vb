@@ -12,9 +12,9 @@ Partial Class PagamentiEmissione3
     Private Sub DataGridCVS_CellEndEdit(sender As Object, e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridCVS.CellEndEdit
         If DataGridCVS Is Nothing Then Exit Sub
         If IsNothing.IsNt(DataGridCVS.Rows.Count) Then Exit Sub
-        If IsNothing.IsNt(DataGridCVS.Rows(PosDgvCvs).Cells("idnum").Value) Then Exit Sub
         PosStartCvs = DataGridCVS.FirstDisplayedScrollingRowIndex
         PosDgvCvs = DataGridCVS.CurrentRow.Index
+        If IsNothing.IsNt(DataGridCVS.Rows(PosDgvCvs).Cells("idnum").Value) Then Exit Sub
         N_riga = DataGridCVS.Rows(PosDgvCvs).Cells("idnum").Value
         Dim Name As String = DataGridCVS.Columns(e.ColumnIndex).Name
         Dim e_column As Integer = e.ColumnIndex
@@ -111,7 +111,7 @@ Partial Class PagamentiEmissione3
                 rs = rrcd0
                 ' Quotes are doubled so the typed code stays inside the SQL literal. The code is
                 ' accepted only if it exists in stati.
-                sql = "select  IdNazionaleStato From stati where  IdNazionaleStato  like '" & Replace(valore, "'", "''") & "'"
+                sql = "select  IdNazionaleStato From stati where  IdNazionaleStato  = '" & Replace(valore, "'", "''") & "'"
                 rs.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
                 If rs.EOF Then
                     rs.Close()
@@ -237,6 +237,8 @@ ErrAgg1:
         ' The payment currency text is looked up only when an id is present.
         If IsNothing.IsNt(C_ValutaB) = False Then
             Valuta.Text = CaricaValore("Valute", "descrizione", "id", C_ValutaB)
+        Else
+            Valuta.Text = ""
         End If
         ' IdValutaOr and IdValuta are different columns. DcValute shows the first and the Valuta
         ' box shows the second.
@@ -258,6 +260,8 @@ ErrAgg1:
         ' below.
         If IsNothing.IsNt(C_Fornitore) = False Then
             C_tipo_contatto = F_IdTipoAnagrafica(C_Fornitore)
+        Else
+            C_tipo_contatto = 0
         End If
         If IsNothing.IsNt(C_tipo_contatto) = True Then
             C_tipo_contatto = 0
