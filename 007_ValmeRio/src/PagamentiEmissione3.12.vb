@@ -174,6 +174,7 @@ errSub:
         End If
         With rrcd1
             .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+            Try
 
             If .EOF Then
                 .AddNew()
@@ -273,7 +274,10 @@ errSub:
             ' Only Manuale = 1 lines are counted in the overall total and in the bank grid.
             .Fields("Manuale").Value = 1
             .Update()
-            .Close()
+            Finally
+                If .EditMode <> ADODB.EditModeEnum.adEditNone Then .CancelUpdate()
+                .Close()
+            End Try
         End With
         'setto il sepa
         sql = "update FornitoriPreparaPagamentiManServer set Sepa = 1"
@@ -547,7 +551,9 @@ errSub:
             DataGrid2.Columns(i).DefaultCellStyle.Format = "#,##0.00"
 
         Next i
+        Exit Sub
 errSub:
+        MsgBox(Err.Description)
         Resume Next
 
     End Sub
