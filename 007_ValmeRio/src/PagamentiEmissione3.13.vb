@@ -62,9 +62,9 @@ Partial Friend Class PagamentiEmissione3
 	End Sub
 	
 	Private Sub Ridimensiona()
-		' Any error from here on is skipped silently. A failed query or a missing column leaves
-		' the grid partly loaded or partly formatted, with no message.
-		On Error Resume Next
+		' Any error from here on stops the loading and shows its message. A failed query or a
+		' missing column leaves the grid partly loaded or partly formatted.
+		On Error GoTo GestioneErrore
 		sql =		" SELECT"
 		sql = sql & vbCrLf & " FEPT.Sepa  "
 		sql = sql & vbCrLf & "  ,FEPT.Emetti  "
@@ -273,6 +273,10 @@ Partial Friend Class PagamentiEmissione3
 			DataGrid1.Rows(0).Selected = False
 			DataGrid1.Rows(PosDgv1).Selected = True
 		End If
+		Exit Sub
+		
+GestioneErrore:
+		MsgBox(Err.Description, MsgBoxStyle.Exclamation)
 		
 	End Sub
 	
