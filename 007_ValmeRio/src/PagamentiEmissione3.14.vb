@@ -419,10 +419,10 @@ Partial Class PagamentiEmissione3
         DataGrid3.Rows(0).Selected = False
 
         If Not IsNt(PosDgv3) Then
-            DataGrid3.FirstDisplayedScrollingRowIndex = PosStart1
+            DataGrid3.FirstDisplayedScrollingRowIndex = PosStart3
             DataGrid3.Rows(DataGrid3.FirstDisplayedScrollingRowIndex).Selected = False
             DataGrid3.Rows(0).Selected = False
-            DataGrid3.Rows(PosDgv1).Selected = True
+            DataGrid3.Rows(PosDgv3).Selected = True
         End If
 
         Exit Sub
@@ -511,7 +511,7 @@ L0:
     End Sub
 
     ''' <summary>
-    ''' This walks every row and copies the text of the Stato column into that row's DescStato cell.
+    ''' This walks every row and, when the Stato column has text, sets that row's CStato cell from IdStato.
     ''' Each row is selected while it is processed and deselected afterwards. Errors on a single row
     ''' are skipped.
     ''' </summary>
@@ -535,8 +535,8 @@ L0:
             If Not IsNt(DataGrid3.Rows(r0).Cells("Stato").Value) Then
                 Stringa = DataGrid3.Rows(r0).Cells("Stato").Value
 
-                Dim dropCell As DataGridViewComboBoxCell = R.Cells("DescStato")
-                dropCell.Value = Stringa
+                Dim dropCell As System.Windows.Forms.DataGridViewComboBoxCell = R.Cells("CStato")
+                dropCell.Value = R.Cells("IdStato").Value
             End If
 
             DataGrid3.Rows(r0).Selected = False
