@@ -42,9 +42,10 @@ Partial Class PagamentiEmissione3
                         End If
 
 
-                        ' From here on, an error jumps to L0, which resumes at the next statement,
-                        ' so one failing update does not stop the rest.
+                        ' From here on, an error jumps to L0, which rolls back the contact and Sepa
+                        ' updates and stops before the grid is changed.
                         On Error GoTo L0
+                        cn.BeginTrans()
                         sql = "Update Contatti Set IdStato = " & C_Stato & " where IDContatto = " & C_ContattoAnagr
                         cn.Execute(sql)
 
@@ -76,6 +77,9 @@ Partial Class PagamentiEmissione3
                         sql = sql + vbCrLf + "And (NOT EXISTS (Select idStato From Stati where Sepa = 1 and IdStato=PagamentiDistintaDefinitiva.IdStato)  "
                         sql = sql + vbCrLf + "OR NOT IdValuta = 1001 ) "
                         cn.Execute(sql)
+                        cn.CommitTrans()
+                        ' The transaction is over, so a later error goes back to the next statement.
+                        On Error Resume Next
 
 LBLSTATI:
                         sql = "Select DescStato from Stati where IdStato = " & C_Stato
@@ -102,7 +106,12 @@ LBLSTATI:
         On Error Resume Next
         Exit Sub
 L0:
-        Resume Next
+        Dim DescErrore As String = Err.Description
+        cn.RollbackTrans()
+        MsgBox(DescErrore)
+        C_Stato = 0
+        C_ContattoAnagr = 0
+        Exit Sub
     End Sub
 
     ''' <summary>
