@@ -33,6 +33,7 @@ Partial Friend Class PagamentiEmissione3
                 C_ValutaB = FunzioniBanche.F_ValutaBanca(C_banca)
                 If Not IsNothing.IsNt(C_ValutaB) Then Valuta.Text = CaricaValoriControlli.CaricaValore("Valute",
                                                                                             "Descrizione", "id", C_ValutaB)
+                If CheckSepa.CheckState = CheckState.Unchecked Then Exit Sub
             End If
 
 
