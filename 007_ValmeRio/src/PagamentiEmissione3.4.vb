@@ -22,7 +22,7 @@ Partial Friend Class PagamentiEmissione3
             Exit Sub
         End If
 
-        If IsDBNull(NomeSocietà.Text) Then
+        If Trim(NomeSocietà.Text) = "" Then
             MsgBox(S_MancaCampoObbl)
             NomeSocietà.Focus()
             Exit Sub
@@ -39,12 +39,12 @@ Partial Friend Class PagamentiEmissione3
             Indirizzo.Focus()
             Exit Sub
         End If
-        If IsDBNull(DataFattura.Text) Then
+        If Trim(DataFattura.Text) = "" Then
             MsgBox(S_MancaCampoObbl)
             DataFattura.Focus()
             Exit Sub
         End If
-        If IsDBNull(NumeroFattura.Text) Then
+        If Trim(NumeroFattura.Text) = "" Then
             MsgBox(S_MancaCampoObbl)
             NumeroFattura.Focus()
             Exit Sub
@@ -67,7 +67,7 @@ Partial Friend Class PagamentiEmissione3
         ' A domestic payment needs the IBAN and its ABI, CAB and CIN parts. A foreign payment
         ' (CheckEstero ticked) needs the SWIFT code instead, which is checked further down.
         If CheckEstero.Checked = False Then
-            If IsDBNull(IBAN.Text) Then
+            If Trim(IBAN.Text) = "" Then
                 MsgBox(S_MancaCampoObbl)
                 IBAN.Focus()
                 Exit Sub
@@ -109,13 +109,13 @@ Partial Friend Class PagamentiEmissione3
             IBAN.Focus()
             Exit Sub
         End If
-        If CheckEstero.Checked = True And IsDBNull(SWIFT.Text) Then
+        If CheckEstero.Checked = True And Trim(SWIFT.Text) = "" Then
             MsgBox(S_MancaCampoObbl)
             SWIFT.Focus()
             Exit Sub
         End If
 
-        If IsDBNull(Banca.Text) Then
+        If Trim(Banca.Text) = "" Then
             MsgBox(S_MancaCampoObbl)
             Banca.Focus()
             Exit Sub
@@ -128,7 +128,7 @@ Partial Friend Class PagamentiEmissione3
         End If
 
 
-        If IsDBNull(Description.Text) Then
+        If Trim(Description.Text) = "" Then
             MsgBox(S_MancaCampoObbl)
             Description.Focus()
             Exit Sub
