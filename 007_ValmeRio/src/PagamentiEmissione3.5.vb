@@ -207,7 +207,7 @@ Partial Friend Class PagamentiEmissione3
                 sql = sql & vbCrLf & " Idconto, "
                 sql = sql & vbCrLf & " NomeConto + ' ' + ContoReport as NomeConto "
                 sql = sql & vbCrLf & " FROM conti "
-                sql = sql & vbCrLf & " where "
+                sql = sql & vbCrLf & " where ("
                 If C_progR <> 10000001 Then
                     sql = sql & vbCrLf & " (idprogetto =  " & C_progR & ") OR (IdProgetto = 10000001)"
                 Else
