@@ -296,7 +296,7 @@ Partial Friend Class PagamentiEmissione3
         Dim DataD As Date
         Dim L_Pagamento As Integer
         NumeroDistinta = C_numerodistinta
-        DataD = TextBox2.Text
+        If IsDate(TextBox2.Text) Then DataD = TextBox2.Text
 
         With rrcd0
 
@@ -340,7 +340,7 @@ Partial Friend Class PagamentiEmissione3
             If NumeroRecord > 1 Then
                 MsgBox("la Distinta può contenere una sola banca !!!")
                 NumeroDistinta = 0
-                DataD = TextBox2.Text
+                If IsDate(TextBox2.Text) Then DataD = TextBox2.Text
                 Exit Sub
             End If
 
@@ -385,7 +385,7 @@ Partial Friend Class PagamentiEmissione3
         While Not rrcd0.EOF
 
 
-            L_Pagamento = rs.Fields("NumeroPagamento").Value
+            If IsNothing.IsNt(L_Fornitore) Then L_Pagamento = rs.Fields("NumeroPagamento").Value
 
             ' First row only: L_Fornitore is still empty, so take the row's own payment number, or
             ' a new one when it has none.
@@ -397,6 +397,7 @@ Partial Friend Class PagamentiEmissione3
                 L_progetto = rs.Fields("idprogettoRendiconto").Value
                 L_SedeCompetenza = rs.Fields("idSedeCompetenza").Value
                 Nota = "Fatt. "
+                L_DataFattura = Nothing
             End If
 
             ' A new supplier, project or site starts a new payment: fresh number and the note
@@ -411,6 +412,7 @@ Partial Friend Class PagamentiEmissione3
                 L_SedeCompetenza = rs.Fields("idSedeCompetenza").Value
                 Nota = ""
                 Nota = "Fatt. "
+                L_DataFattura = Nothing
             End If
 
             If Not IsNothing.IsNt(rs.Fields("NumeroFattura").Value) Then
@@ -420,6 +422,7 @@ Partial Friend Class PagamentiEmissione3
             ' The invoice date is appended only when it differs from L_DataFattura.
             If Not CDate(L_DataFattura) = rs.Fields("DataFattura").Value Then
                 Nota = Nota & " del " & rs.Fields("DataFattura").Value
+                L_DataFattura = rs.Fields("DataFattura").Value
             End If
 
             Nota = Trim(Nota)
@@ -457,12 +460,17 @@ Partial Friend Class PagamentiEmissione3
         Ridimensiona()
         RidimensionaCsv()
         Exit Sub
-' Show the error, log the failing SQL, then continue with the next statement, so the loop and the
-' final save still run after a failed row.
+' Show the error, log the failing SQL, close the recordset and stop, so the batch is neither
+' saved nor printed after a failed step.
 Errore:
         MsgBox(Err.Description)
         SalvaInTxtComando(sql)
-        Resume Next
+        If rrcd0.State = ADODB.ObjectStateEnum.adStateOpen Then
+            If rrcd0.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd0.CancelUpdate()
+            rrcd0.Close()
+        End If
+        ProgressBar1.Visible = False
+        Exit Sub
 
     End Sub
 
