@@ -211,16 +211,16 @@ Partial Friend Class PagamentiEmissione3
         'cancello  la distinta appena emessa dalla tabella FornitoriPreparaPagamentiManServer
         sql = "DELETE   FROM FornitoriPreparaPagamentiManServer"
         sql = sql & vbCrLf & " Where Emetti = 1"
-        If CheckEstero.CheckState <> CheckState.Checked Then
-            sql = sql & vbCrLf & " and idvalutaOr = 1001"
-            sql = sql & vbCrLf & " and IdStato = 1"
+        sql = sql & vbCrLf & " AND Manuale = 1"
+        If CheckSepa.CheckState = CheckState.Checked Then
+            sql = sql & vbCrLf & " And Sepa = 1"
             sql = sql & vbCrLf & " and idvaluta = 1001"
-        Else
-            If CheckEuro.CheckState = CheckState.Checked Then
-                sql = sql & vbCrLf & " and idvaluta = 1001"
-            Else
-                sql = sql & vbCrLf & " and Estero = 1"
-            End If
+        End If
+        If CheckEstero.CheckState = CheckState.Checked Then
+            sql = sql & vbCrLf & " and Estero = 1"
+        End If
+        If CheckEuro.CheckState = CheckState.Checked Then
+            sql = sql & vbCrLf & " and idvaluta = 1001"
         End If
         sql = sql & vbCrLf & " And NumeroDistinta = " & NrDistinta
         sql = sql & vbCrLf & " And idBanca=" & C_BancaFiltra
@@ -239,12 +239,12 @@ Partial Friend Class PagamentiEmissione3
 
         Exit Sub
 
-' Resume Next goes on with the statement after the one that failed, so a failed INSERT still lets
-' the DELETE and the renumbering run. The failing statement is kept by SalvaInTxtComando.
+' After an error the remaining statements are skipped, so a failed INSERT does not let the DELETE
+' and the renumbering run. The failing statement is kept by SalvaInTxtComando.
 errori:
         MsgBox(Err.Description)
         SalvaInTxtComando(sql)
-        Resume Next
+        Exit Sub
 
     End Sub
 
