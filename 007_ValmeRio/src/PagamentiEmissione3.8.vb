@@ -28,7 +28,7 @@ Partial Friend Class PagamentiEmissione3
 			sql = sql & vbCrLf & " WHERE "
 			' In this view a project other than 10000001 lists its own accounts, while project
 			' 10000001 is limited to IdMastro 4.
-			If IsNt(C_progR = 10000001) = False Then
+			If Not (C_progR = 10000001) Then
 				sql = sql & vbCrLf & " (idprogetto =  " & C_progR & ") "
 			Else
 				sql = sql & vbCrLf & "(idprogetto = 10000001 and IdMastro = 4 ) "
@@ -262,7 +262,12 @@ Partial Friend Class PagamentiEmissione3
 					' IdNum is passed as a parameter of type adDouble, matching the Double ids
 					' used on this form.
 					Comando.Parameters.Append(Comando.CreateParameter("IdNum", ADODB.DataTypeEnum.adDouble, ADODB.ParameterDirectionEnum.adParamInput, , DataGrid1.Rows.Item(DataGrid1.CurrentRow.Index).Cells.Item("idNum").Value))
+					Err.Clear()
 					Comando.Execute()
+					If Err.Number <> 0 Then
+						MsgBox(Err.Description)
+						DataGrid1.Rows.Item(DataGrid1.CurrentRow.Index).Cells.Item(e.ColumnIndex).Value = (i = 0)
+					End If
 					On Error Resume Next
 
 			End Select
