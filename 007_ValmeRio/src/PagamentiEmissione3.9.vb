@@ -21,11 +21,11 @@ Partial Friend Class PagamentiEmissione3
 			SalvaValore = ""
 		Else
 			On Error GoTo errore
-			If IsNumeric(Valore) Then
+			If IsNumeric(Valore) And Not ColonnaAnagrafica(NomeColonna) Then
 				Dim Numero As Double = Valore
 				Valore = Numero
 			End If
-			If IsNumeric(Valore) Then
+			If IsNumeric(Valore) And Not ColonnaAnagrafica(NomeColonna) Then
 				Dim cr As ADODB.Recordset = rrcd1
 				sql = "Select  " & NomeColonna & " from FornitoriPreparaPagamentiManServer"
 				sql = sql & vbCrLf & " where  IdNum=" & DataGrid1.Rows(PosDgv1).Cells("IdNum").Value
@@ -188,6 +188,15 @@ errore:
 			N_riga = 0
 		End If
 	End Sub
+
+	Private Function ColonnaAnagrafica(ByVal NomeColonna As String) As Boolean
+		Select Case NomeColonna
+			Case "Intestatario", "Sportello", "Indirizzo", "Città", "StatoOProvincia", "CAP", "ABI", "Cab", "CCorrente", _
+					"Cin", "SWIFT", "Codicefiscale", "PartitaIva"
+				Return True
+		End Select
+		Return False
+	End Function
 
 	Private Sub DataGrid2_DataError(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewDataErrorEventArgs) Handles DataGrid2.DataError
 		Dim errore As String = e.ToString
