@@ -318,6 +318,7 @@ vai:
             C_Abi = ""
             C_Cab = ""
             C_Ccorrente = ""
+            CCorrente.Text = C_Ccorrente
 
             If VerificaIban(IBAN.Text) = True Then
                 C_Cin = P_Cin
