@@ -27,18 +27,18 @@ Partial Friend Class PagamentiEmissione3
 		CheckEstero.CheckState = System.Windows.Forms.CheckState.Unchecked
 		rrcd0.Open(sql, cn, 1, 2)
 		If rrcd0.EOF = False Then
-			' A null currency leaves C_ValutaB at its previous value instead of resetting it.
-			If IsDBNull(rrcd0.Fields("Idvaluta").Value) = False Then C_ValutaB = rrcd0.Fields("Idvaluta").Value
+			' A null currency resets C_ValutaB to 0.
+			If IsDBNull(rrcd0.Fields("Idvaluta").Value) = False Then C_ValutaB = rrcd0.Fields("Idvaluta").Value Else C_ValutaB = 0
 
 			' An account group ending in ".2" or a currency id above 1001 marks the bank as
 			' foreign, even when the currency is 1001.
 			If rrcd0.Fields("idGruppi").Value Like "*.2" Or C_ValutaB > 1001 Then
 				CheckEstero.CheckState = System.Windows.Forms.CheckState.Checked
 			End If
-			If IsDBNull(rrcd0.Fields("ccorrente").Value) = False Then CCorr.Text = Trim(rrcd0.Fields("ccorrente").Value)
+			If IsDBNull(rrcd0.Fields("ccorrente").Value) = False Then CCorr.Text = Trim(rrcd0.Fields("ccorrente").Value) Else CCorr.Text = ""
 			If IsDBNull(rrcd0.Fields("NomeConto").Value) = False Then NomeB.Text = rrcd0.Fields("NomeConto").Value
 			If IsDBNull(rrcd0.Fields("Iban").Value) = False Then IbanSwift.Text = Trim(rrcd0.Fields("Iban").Value)
-			If IsDBNull(rrcd0.Fields("Swift").Value) = False Then MioBic.Text = Trim(rrcd0.Fields("Swift").Value)
+			If IsDBNull(rrcd0.Fields("Swift").Value) = False Then MioBic.Text = Trim(rrcd0.Fields("Swift").Value) Else MioBic.Text = ""
 		End If
 		rrcd0.Close()
 		If C_ValutaB <> 1001 Then P_Sepa = False : CheckSepa.CheckState = Windows.Forms.CheckState.Unchecked
