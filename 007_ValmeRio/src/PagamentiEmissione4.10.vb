@@ -396,36 +396,42 @@ Partial Class PagamentiEmissione4
             sql = "Update PagamentiDistintaDefinitiva set"
             sql = sql & vbCrLf & " MioIban = (SELECT Iban from Banchesedi where idconto = " & C_ContoBanca & ")"
             sql = sql & vbCrLf & " WHERE  NumeroDistinta  =  " & Id_Distinta
+            sql = sql & vbCrLf & " AND Presentata = 0"
             sql = sql & vbCrLf & " AND NOT (SELECT Iban from Banchesedi where idconto = " & C_ContoBanca & ") IS NULL"
             cn.Execute(sql)
 
             sql = "Update PagamentiDistintaDefinitiva set"
             sql = sql & vbCrLf & " MioSwift = (SELECT Swift from Banchesedi where idconto = " & C_ContoBanca & ")"
             sql = sql & vbCrLf & " WHERE  NumeroDistinta  =  " & Id_Distinta
+            sql = sql & vbCrLf & " AND Presentata = 0"
             sql = sql & vbCrLf & " AND NOT (SELECT Swift from Banchesedi where idconto = " & C_ContoBanca & ") IS NULL"
             cn.Execute(sql)
 
             sql = "Update PagamentiDistintaDefinitiva set"
             sql = sql & vbCrLf & " MioAbi = (SELECT ABi from Banchesedi where idconto = " & C_ContoBanca & ")"
             sql = sql & vbCrLf & " WHERE  NumeroDistinta  =  " & Id_Distinta
+            sql = sql & vbCrLf & " AND Presentata = 0"
             sql = sql & vbCrLf & " AND NOT (SELECT ABi from Banchesedi where idconto = " & C_ContoBanca & ") IS NULL"
             cn.Execute(sql)
 
             sql = "Update PagamentiDistintaDefinitiva set"
             sql = sql & vbCrLf & " MioCin = (SELECT Cin from Banchesedi where idconto = " & C_ContoBanca & ")"
             sql = sql & vbCrLf & " WHERE  NumeroDistinta  =  " & Id_Distinta
+            sql = sql & vbCrLf & " AND Presentata = 0"
             sql = sql & vbCrLf & " AND NOT (SELECT Cin from Banchesedi where idconto = " & C_ContoBanca & ") IS NULL"
             cn.Execute(sql)
 
             sql = "Update PagamentiDistintaDefinitiva set"
             sql = sql & vbCrLf & " MioCab = (SELECT CAB from Banchesedi where idconto = " & C_ContoBanca & ")"
             sql = sql & vbCrLf & " WHERE  NumeroDistinta  =  " & Id_Distinta
+            sql = sql & vbCrLf & " AND Presentata = 0"
             sql = sql & vbCrLf & " AND NOT (SELECT CAB from Banchesedi where idconto = " & C_ContoBanca & ") IS NULL"
             cn.Execute(sql)
 
             sql = "Update PagamentiDistintaDefinitiva set"
             sql = sql & vbCrLf & " MioCCorrente = (SELECT ccorrente from Banchesedi where idconto = " & C_ContoBanca & ")"
             sql = sql & vbCrLf & " WHERE  NumeroDistinta  =  " & Id_Distinta
+            sql = sql & vbCrLf & " AND Presentata = 0"
             sql = sql & vbCrLf & " AND NOT (SELECT ccorrente from Banchesedi where idconto = " & C_ContoBanca & ") IS NULL"
             cn.Execute(sql)
 
@@ -435,6 +441,7 @@ Partial Class PagamentiEmissione4
 errore:
         MsgBox(Err.Description)
         SalvaInTxtComando(sql)
+        If sql.StartsWith(" DELETE FROM PagamentiDistintaDefinitiva") Then Exit Sub
         Resume Next
     End Sub
 
