@@ -288,7 +288,7 @@ Partial Class PagamentiEmissione4
             TextBox1.Focus()
             Exit Sub
         End If
-        If IsNt(TextBox1.Text) Then
+        If Not IsDate(TextBox2.Text) Then
             TextBox2.Focus()
             Exit Sub
         End If
@@ -401,8 +401,8 @@ Scegli:
             StringaDistinta = "SEPA_"
             StringaDistinta = StringaDistinta & Denominazione & "_"
             ' Date and time parts are joined without zero padding. For example, month 3 and day 7
-            ' add "37" after the year, and 9:05:02 adds "952". CDate raises if TextBox2 holds no
-            ' date, which sends control back to Scegli.
+            ' add "37" after the year, and 9:05:02 adds "952". TextBox2 was checked as a date
+            ' before the folder choice.
             StringaDistinta = StringaDistinta & Year(CDate(TextBox2.Text)) & Month(CDate(TextBox2.Text)) & Day(CDate(TextBox2.Text))
             StringaDistinta = StringaDistinta & Hour(Now) & Minute(Now) & Second(Now)
             StringaDistinta = StringaDistinta & "_" & Id_Distinta & ".XML"
