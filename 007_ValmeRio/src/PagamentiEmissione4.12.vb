@@ -60,9 +60,8 @@ Partial Friend Class PagamentiEmissione4
 	Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
       If Not IsNt(TextBox1.Text) Then
          ' Only the year is checked. In year Y, dates up to Y+1 pass, Y+2 is rejected, and past
-         ' dates are accepted. Text that does not convert to a date raises an error here, since
-         ' this handler has no error trap.
-         If Year(TextBox1.Text) > Year(Today) + 1 Then
+         ' dates are accepted. Text that does not convert to a date is rejected the same way.
+         If Not IsDate(TextBox1.Text) OrElse Year(TextBox1.Text) > Year(Today) + 1 Then
             MsgBox(S_WrongDate)
             TextBox1.Text = ""
             Exit Sub
@@ -103,6 +102,11 @@ Partial Friend Class PagamentiEmissione4
       If Not IsNt(TextBox3.Text) Then
          
          
+         If Not IsDate(TextBox3.Text) Then
+            MsgBox(S_WrongDate)
+            TextBox3.Text = ""
+            Exit Sub
+         End If
          ' The value date goes only to PagamentiDistintaDefinitiva rows that are SEPA, marked to
          ' issue and not yet presented.
          sql = "Update PagamentiDistintaDefinitiva  SET DataValuta= ?"
@@ -172,6 +176,7 @@ Partial Friend Class PagamentiEmissione4
                Valore = ControllaCheckCell(DataGrid1, e.ColumnIndex)
                ' A negative result from ControllaCheckCell is stored as 1.
                If Valore < 0 Then Valore = 1
+               If DataGrid1.CurrentRow Is Nothing Then Exit Sub
                ' The grid position is captured before the update and the refresh calls below.
                PosStart1 = DataGrid1.FirstDisplayedScrollingRowIndex
                PosDgv1 = DataGrid1.CurrentRow.Index
