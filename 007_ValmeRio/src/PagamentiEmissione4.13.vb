@@ -40,15 +40,17 @@ Partial Friend Class PagamentiEmissione4
         End If
         On Error GoTo errore
         Dim NumeroV As Double
-        ' Numeric text is rewritten through a Double, so "007" is stored as "7".
-        If IsNumeric(Vecchio) Then
+        Dim Testuale As Boolean = (C = "Intestatario" Or C = "Sportello" Or C = "Indirizzo" Or C = "Città" Or C = "StatoOProvincia" Or C = "CAP" _
+                Or C = "Stato" Or C = "Iban" Or C = "ABI" Or C = "CAB" Or C = "Cab" Or C = "CCorrente" Or C = "Cin" Or C = "SWIFT" Or C = "Banca")
+        ' Numeric text of other columns is rewritten through a Double, so "007" is stored as "7".
+        If IsNumeric(Vecchio) And Not Testuale Then
             NumeroV = CDbl(Vecchio)
             Vecchio = NumeroV
         End If
 
-        ' Numeric values only update the one IdNum row and then exit, so BancheSedi and the other
-        ' rows of the same account are not touched.
-        If IsNumeric(Vecchio) Then
+        ' Numeric values of other columns only update the one IdNum row and then exit; bank-detail
+        ' columns are kept as text and go on to BancheSedi and the other rows of the same account.
+        If IsNumeric(Vecchio) And Not Testuale Then
             Dim rs As Recordset
             rs = rrcd1
             sql = "Select  " + C + " from FornitoriPreparaPagamentiManServer"
@@ -138,7 +140,7 @@ Partial Friend Class PagamentiEmissione4
                 sql = sql & vbCrLf & " where  IdContoF=" & DataGrid1.Rows(PosDgv1).Cells("IdContoF").Value
                 cn.Execute(sql)
             End If
-            If C = "Stato" Or C = "Iban" Or C = "ABI" Or C = "CAB" Or C = "CCorrente" Or C = "Cin" Or C = "SWIFT" Then
+            If C = "Stato" Or C = "Iban" Or C = "ABI" Or C = "CAB" Or C = "Cab" Or C = "CCorrente" Or C = "Cin" Or C = "SWIFT" Then
                 sql = "UPDATE BancheSedi SET " + C + " ='" & VecchioSql & "'"
                 sql = sql & vbCrLf & " where  IdConto=" & DataGrid1.Rows(PosDgv1).Cells("IdContoF").Value
                 cn.Execute(sql)
@@ -171,6 +173,10 @@ Partial Friend Class PagamentiEmissione4
 ' On failure the cell shows SalvaValore again and N_riga is reset to 0.
 errore:
         MsgBox(Err.Description)
+        If rrcd1 IsNot Nothing AndAlso (rrcd1.State And ObjectStateEnum.adStateOpen) <> 0 Then
+            If rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
         DataGrid1.Rows(PosDgv1).Cells(ColonnaIndex).Value = SalvaValore
         SalvaValore = ""
         N_riga = 0
@@ -256,7 +262,9 @@ errore:
             sql = sql & vbCrLf & " where  IdBanca=" & DataGrid2.Rows(PosDgv2).Cells("IdBanca").Value
             sql = sql & vbCrLf & "" & " AND  DataPresentazione=" & StringaData(DataGrid2.Rows(PosDgv2).Cells("DataPresentazione").Value)
 
+            Err.Clear()
             cn.Execute(sql)
+            If Err.Number <> 0 Then MsgBox(Err.Description)
             Ridimensiona()
             RidimensioBanche()
         Else
