@@ -35,7 +35,7 @@ Partial Friend Class PagamentiEmissione4
 
             Valore = DataGrid2.Rows(PosDgv2).Cells(Vettore).Value
         End If
-        Valore = DataGrid2.Rows(PosDgv2).Cells(Vettore).Value
+        If IsDBNull(DataGrid2.Rows(PosDgv2).Cells(Vettore).Value) = False Then Valore = DataGrid2.Rows(PosDgv2).Cells(Vettore).Value
 
 
         If IsNt(Valore) Then
@@ -47,13 +47,13 @@ Partial Friend Class PagamentiEmissione4
 
         On Error GoTo errore
 
-        If IsNumeric(Valore) Then
+        If IsNumeric(Valore) And DataGrid2.Columns(N_campo).ValueType IsNot GetType(String) Then
             Val_ric = CDbl(Valore)
-            Valore = Val_ric
+            Valore = Val_ric.ToString(System.Globalization.CultureInfo.InvariantCulture)
         End If
 
 
-        If IsNumeric(Valore) Then
+        If IsNumeric(Valore) And DataGrid2.Columns(N_campo).ValueType IsNot GetType(String) Then
             sql = "UPDATE  FornitoriPreparaPagamentiManServer SET " & Vettore & "=" & Valore
             sql = sql & vbCrLf & " where  " & CampoDiRicerca & "=" & DataGrid2.Rows(PosDgv2).Cells(CampoDiRicerca).Value
             cn.Execute(sql)
@@ -117,11 +117,11 @@ Partial Friend Class PagamentiEmissione4
         End If
 
         If Vettore = "MioIBAN" Then
+            Valore = Replace(Valore, vbCrLf, "")
             sql = "UPDATE  FornitoriPreparaPagamentiManServer SET " & Vettore & "='" & Replace(Valore, "'", "''") & "'"
             sql = sql & vbCrLf & " where  " & CampoDiRicerca & "=" & DataGrid2.Rows(PosDgv2).Cells(CampoDiRicerca).Value
             cn.Execute(sql)
             Dim Xi As Double
-            Valore = Replace(Valore, vbCrLf, "")
             If VerificaIban(Valore) Then
                 Xi = DataGrid2.Rows(PosDgv2).Cells("IdBanca").Value
                 MIOCcorrente = ""
@@ -321,7 +321,7 @@ errore:
                     C_Cin = P_Cin
                     If Not IsNt(P_Abi) Then C_Abi = P_Abi
                     If Not IsNt(P_Cab) Then C_Cab = P_Cab
-                    If Not IsNt(P_CCorr) Then C_Ccorrente = DCCorr.Text
+                    If Not IsNt(P_CCorr) Then C_Ccorrente = P_CCorr : DCCorr.Text = P_CCorr
 
                     If IsNt(C_Abi) = False Then rrcd1.Fields("Abi").Value = C_Abi
                     If IsNt(C_Cab) = False Then rrcd1.Fields("Cab").Value = C_Cab
@@ -341,8 +341,8 @@ errore:
                 rrcd1.Fields("Stato").Value = CaricaValore("Stati", "ISOIban", "idStato", C_Stato)
             End If
             rrcd1.Update()
-            rrcd1.Close()
         End If
+        rrcd1.Close()
         Exit Sub
 errore:
         MsgBox(Err.Description)
