@@ -21,6 +21,7 @@ Partial Friend Class PagamentiEmissione4
 		' again.
 		RsS = rrcd1
 		RsS.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic, - 1)
+		Try
 		
 		If RsS.EOF Then
 			RsS.AddNew()
@@ -86,11 +87,11 @@ Partial Friend Class PagamentiEmissione4
 			RsS.Fields("ImportoPagamentoVal").Value = ImportoVal.Text
 		End If
 		RsS.Fields("NomeSocietà").Value = CaricaValore("BancheSedi",  "Intestatario", "IdConto", C_Conto)
-		RsS.Fields("Indirizzo").Value = CaricaValore("Elencosedi",  "Città", "IdSede", C_sedeCom)
+		RsS.Fields("Indirizzo").Value = CaricaValore("Elencosedi",  "Indirizzo", "IdSede", C_sedeCom)
 		
 		RsS.Fields("Città").Value = CaricaValore("Elencosedi",  "Città", "IdSede", C_sedeCom)
 		RsS.Fields("StatoOProvincia").Value = CaricaValore("Elencosedi",  "StatoOProvincia", "IdSede", C_sedeCom)
-		RsS.Fields("CAP").Value = CaricaValore("Elencosedi",  "StatoOProvincia", "IdSede", C_sedeCom)
+		RsS.Fields("CAP").Value = CaricaValore("Elencosedi",  "CAP", "IdSede", C_sedeCom)
 		
 		RsS.Fields("IdStato").Value = C_Stato
 		
@@ -132,6 +133,11 @@ Partial Friend Class PagamentiEmissione4
 		RsS.Fields("Presentata").Value = 0
 		
 		RsS.Update()
+		Catch
+			If RsS.EditMode <> ADODB.EditModeEnum.adEditNone Then RsS.CancelUpdate()
+			RsS.Close()
+			Throw
+		End Try
 		
 		RsS.Close()
 		RsS = Nothing
