@@ -364,7 +364,7 @@ FineData:
             If IsNt(TextBox3.Text) = False Then
                 If Year(CDate(TextBox3.Text)) > Year(Today) + 1 Then
                     MsgBox(S_WrongDate)
-                    TextBox1.Text = ""
+                    TextBox3.Text = ""
                     Exit Sub
                 End If
                 ' Only rows whose value date is earlier than the presentation date are moved.
