@@ -122,6 +122,7 @@ Err_P:
 		Else
 			sql = sql & vbCrLf & " AND Sepa = 0 "
 		End If
+		sql = sql & vbCrLf & " AND   (ImportoPagamento-ImportoRitenuta) > 0 "
 		
 		
 		rrcdPag.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
@@ -187,8 +188,8 @@ Err_P:
 		
 		'Transazione generale
 		ApriTesto(C_str)
-		' The header total comes from the first query, which lacks the net-of-withholding filter,
-		' so it can differ from the sum of the rows written below.
+		' The header total comes from the first query, which applies the same filters as the
+		' rows written below.
 		XMLSepaTesta(A_Contatore, ImpPag, StringaDistinta, IdentificativoCbi, EnteCbi)
 		Dim Pagamento As Decimal
 		On Error GoTo Err_P
@@ -251,27 +252,39 @@ Err_P:
 		
 		MsgBox("Num. Reg. da " & NrInizio & " a " & NrNrFine)
 		
-		' This update has no Sepa filter, so rows of the other payment type in the same batch are
-		' also marked submitted.
+		' This update uses the same filters as the rows written, so rows of the other payment type
+		' in the same batch are not marked submitted.
 		sql = "UPDATE PagamentiDistintaDefinitiva SET Presentata = 1"
 		sql = sql & vbCrLf & " WHERE        "
 		sql = sql & vbCrLf & " NumeroDistinta =  " & Id_Distinta
 		sql = sql & vbCrLf & " AND   Emetti =1 "
+		If P_Sepa = True Then
+			sql = sql & vbCrLf & " AND Sepa = 1 "
+			sql = sql & vbCrLf & " AND PagInEuro = 1 "
+		Else
+			sql = sql & vbCrLf & " AND Sepa = 0 "
+		End If
+		sql = sql & vbCrLf & " AND   (ImportoPagamento-ImportoRitenuta) > 0 "
 		cn.Execute(sql)
 		
 		sql = "UPDATE FornitoriEmettiPagamenti SET Presentata = 1"
 		sql = sql & vbCrLf & " WHERE        "
 		sql = sql & vbCrLf & " NumeroDistinta =  " & Id_Distinta
 		sql = sql & vbCrLf & " AND Emetti=1        "
+		sql = sql & vbCrLf & " AND NOT EXISTS (SELECT * FROM PagamentiDistintaDefinitiva WHERE NumeroDistinta = " & Id_Distinta & " AND Emetti = 1 AND Presentata = 0) "
 		cn.Execute(sql)
 		Exit Sub
 		
 Err_P: 
 		MsgBox(Err.Description)
 		SalvaInTxtComando(sql)
-		' After logging the statement, execution carries on with the next line, so the file and
-		' the updates continue past a failed row.
-		Resume Next
+		' After logging the statement, the open rows are released and the emission stops, so
+		' the file is not closed and the rows left are not marked submitted.
+		If rrcdPag.State <> ADODB.ObjectStateEnum.adStateClosed Then
+			If rrcdPag.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcdPag.CancelUpdate()
+			rrcdPag.Close()
+		End If
+		Exit Sub
 	End Sub
 	''' <summary>
 	''' Same file output as Emissione, but rows are not registered, numbered or marked submitted.
@@ -313,6 +326,7 @@ Err_P:
 		Else
 			sql = sql & vbCrLf & " AND Sepa = 0 "
 		End If
+		sql = sql & vbCrLf & " AND   (ImportoPagamento-ImportoRitenuta) > 0 "
 		
 		
 		rrcdPag.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
