@@ -34,22 +34,23 @@ Partial Friend Class PagamentiEmissione4
         Else
             sql = sql & vbCrLf & " AND Sepa = 0 "
         End If
+        sql = sql & vbCrLf & " AND   (ImportoPagamento-ImportoRitenuta) > 0 "
 
         rrcdPag.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         If rrcdPag.EOF = True Then
             rrcdPag.Close()
             Exit Sub
         End If
-        ' InnTot goes into the file header. This sum query has no filter on ImportoPagamento -
-        ' ImportoRitenuta, unlike the detail query below.
+        ' InnTot goes into the file header. This sum query uses the same ImportoPagamento -
+        ' ImportoRitenuta filter as the detail query below.
         InnTot = rrcdPag.Fields(0).Value
         rrcdPag.Close()
 
         Dim IdRich As String
         Dim NomeEnte As String
         ' Errors are ignored while the CBI identifiers are read. A failed call leaves the value
-        ' empty, so the fallback below applies. The error handler is turned back on just before
-        ' the loop.
+        ' empty, so the fallback below applies. The error handler is turned back on right after
+        ' the identifiers are read.
         On Error Resume Next
         IdRich = F_IdentificativoCBI()
         If IsNt(IdRich) Then IdRich = "SIA" & CodiceSia
@@ -57,6 +58,7 @@ Partial Friend Class PagamentiEmissione4
         NomeEnte = F_EnteCBI()
         If IsNt(NomeEnte) Then NomeEnte = "SIA"
         Firma = F_Firma()
+        On Error GoTo Err_EmissioneEstero
         sql = " SELECT "
         sql = sql & vbCrLf & " *"
 
@@ -108,6 +110,7 @@ Partial Friend Class PagamentiEmissione4
                 InnImp = rrcdPag.Fields("ImportoPagamento").Value
                 Tot = Tot + InnImp
 
+                NumeroFattura = ""
                 If Not IsNt(rrcdPag.Fields("NumeroFattura").Value) Then
                     Stringa = Trim(rrcdPag.Fields("NumeroFattura").Value)
                     Dim InnLen As Integer
@@ -181,12 +184,16 @@ Partial Friend Class PagamentiEmissione4
         cn.Execute(sql)
 
         Exit Sub
-' Resume Next continues after the failing statement. The sql written to the log is the last one
+' The handler closes the recordset and leaves the sub. The sql written to the log is the last one
 ' built, which may not be the one that failed.
 Err_EmissioneEstero:
         MsgBox(Err.Description)
         SalvaInTxtComando(sql)
-        Resume Next
+        If rrcdPag.State = ObjectStateEnum.adStateOpen Then
+            If rrcdPag.EditMode <> EditModeEnum.adEditNone Then rrcdPag.CancelUpdate()
+            rrcdPag.Close()
+        End If
+        Exit Sub
     End Sub
     ''' <summary>
     ''' Builds the same file as EmissioneEstero. It does not call LggRegistra, set NumeroPagamento,
@@ -218,6 +225,7 @@ Err_EmissioneEstero:
         Else
             sql = sql & vbCrLf & " AND Sepa = 0 "
         End If
+        sql = sql & vbCrLf & " AND   (ImportoPagamento-ImportoRitenuta) > 0 "
 
         rrcdPag.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         If rrcdPag.EOF = True Then
@@ -236,6 +244,7 @@ Err_EmissioneEstero:
         NomeEnte = F_EnteCBI()
         If IsNt(NomeEnte) Then NomeEnte = "SIA"
         Firma = F_Firma()
+        On Error GoTo Err_EmissioneEstero
         sql = " SELECT "
         sql = sql & vbCrLf & " *"
 
@@ -281,7 +290,8 @@ Err_EmissioneEstero:
                 Tot = Tot + InnImp
 
                 ' This reads MaxNumFatt rather than NumeroFattura, and there is no fallback text.
-                ' When the value is missing, NumeroFattura keeps whatever the previous row left.
+                ' When the value is missing, NumeroFattura stays empty.
+                NumeroFattura = ""
                 If Not IsNt(rrcdPag.Fields("MaxNumFatt").Value) Then
                     Stringa = Trim(rrcdPag.Fields("MaxNumFatt").Value)
                     Dim InnLen As Integer
