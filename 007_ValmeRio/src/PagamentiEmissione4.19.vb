@@ -10,8 +10,8 @@ Partial Friend Class PagamentiEmissione4
     ''' account.
     ''' </summary>
     Private Sub LggRegistra()
-        ' With Resume Next below, a failing statement shows its message and execution continues
-        ' with the next one, so later rows are still written.
+        ' A failing statement shows its message, the rows of this entry are rolled back and the
+        ' procedure stops.
         On Error GoTo errorHandler
         ' Every row, Ref_Nr and the link record use Id_SedeGlobale, so it must be set before
         ' anything is written.
@@ -65,6 +65,9 @@ Partial Friend Class PagamentiEmissione4
         avere = rrcdPag!ImportoPagamentoVal
         Dim avereT As Decimal
         avereT = avere
+        Dim inTrans As Boolean
+        cn.BeginTrans()
+        inTrans = True
         rrcd4.Open("select * from partitadoppia where idtransazione =0", cn, adOpenKeyset, adLockPessimistic)
         rrcd4.AddNew()
         rrcd4!DataTransazione = rrcdPag!DataPresentazione
@@ -344,6 +347,8 @@ Partial Friend Class PagamentiEmissione4
         End If
         ' The recordset is closed before P_AggiornaLoco runs on the same transaction number.
         rrcd4.Close()
+        cn.CommitTrans()
+        inTrans = False
         P_AggiornaLoco(iii, Id_SedeGlobale)
         With rrcd1
             ' At most one link record per transaction and site is kept; an existing one is reused.
@@ -374,7 +379,20 @@ errorHandler:
         ' sql holds the link query only once it is built; an earlier error logs whatever sql
         ' already held.
         SalvaInTxtComando(sql)
-        Resume Next
+        If rrcd4.State = ADODB.ObjectStateEnum.adStateOpen Then
+            If rrcd4.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
+            rrcd4.Close()
+        End If
+        If inTrans Then
+            inTrans = False
+            cn.RollbackTrans()
+        End If
+        If rrcd1.State = ADODB.ObjectStateEnum.adStateOpen Then
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        Me.Cursor = Cursors.Default
+        Exit Sub
 
     End Sub
 
