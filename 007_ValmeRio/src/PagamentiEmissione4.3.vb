@@ -68,7 +68,7 @@ Partial Friend Class PagamentiEmissione4
                 C_banca = 0
                 DCBanca.Focus()
                 Exit Sub
-            Else
+            ElseIf CheckSepa.CheckState = CheckState.Checked Then
                 ' SEPA mode sets the SEPA and euro flags together and clears the foreign flag,
                 ' keeping the three checkboxes in step with their flags.
                 CheckSepa.CheckState = CheckState.Checked
@@ -117,6 +117,7 @@ Partial Friend Class PagamentiEmissione4
         Else
 
             'Se tolgo la spunta metto in cb le pe non sepa
+            P_Sepa = False
             sql = "SELECT "
             sql = sql & vbCrLf & " C.idconto "
             sql = sql & vbCrLf & " ,C.NomeConto+ ' ' + C.contoreport as NomeConto"
@@ -133,7 +134,7 @@ Partial Friend Class PagamentiEmissione4
                 sql = sql & vbCrLf & " (( C.idmastro = 3 and C.idgruppi like 'C.IV.1.2' )  Or (BS.Idsede > 1 ))"
             End If
             sql = sql & vbCrLf & " And Not GC.BExcl = 1"
-            ' This filter follows P_Sepa, which this branch never changes, rather than the
+            ' This filter follows P_Sepa, which this branch clears above, rather than the
             ' checkbox state.
             If P_Sepa = True Then
                 sql = sql & vbCrLf & " and EXISTS ( SELECT IdStato From Stati Where IdStato = BS.IdStato and Sepa=1)"
