@@ -36,6 +36,7 @@ Partial Friend Class PagamentiEmissione4
             ' written back from C_banca.
             DCBanca.Text = CaricaValore("conti", "NomeConto+ ' ' + contoreport", "IdConto", C_banca)
         Else
+            P_Estero = False
             sql = "SELECT Id,Descrizione FROM Valute WHERE Id = 1001"
             CaricaCB(DcValute, sql, "descrizione", "id")
             C_Valuta = 1001
@@ -51,6 +52,10 @@ Partial Friend Class PagamentiEmissione4
                 CheckEstero.CheckState = CheckState.Checked
                 P_Sepa = False
                 P_Estero = True
+                sql = StringaDcValute()
+                CaricaCB(DcValute, sql, "descrizione", "id")
+                C_Valuta = C_ValutaB
+                DcValute.Text = CaricaValore("Valute", "Descrizione", "id", C_ValutaB)
             End If
             If Not IsNt(C_banca) Then
                 ' A bank that F_Sepa rejects cannot be used in non-foreign mode, so the checkbox
