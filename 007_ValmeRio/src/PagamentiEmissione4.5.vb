@@ -17,6 +17,8 @@ Partial Friend Class PagamentiEmissione4
         ' With no bank selected, only IBAN and name are cleared; the account number and BIC keep
         ' their previous text.
         If IsNt(C_banca) Then Exit Sub
+        CCorr.Text = ""
+        MioBic.Text = ""
         sql = " SELECT  "
         sql = sql & vbCrLf & "FEP.IDBanca"
         sql = sql & vbCrLf & ", C.NomeConto As BLine"
@@ -45,8 +47,9 @@ Partial Friend Class PagamentiEmissione4
         With rrcd0
             .Open(sql, cn, 3, 3)
             If Not .EOF Then
-                ' C_ValutaB is only overwritten when IDValuta is not null; otherwise the value
-                ' left by an earlier call stays.
+                ' C_ValutaB is only overwritten when IDValuta is not null; otherwise it stays 0,
+                ' as when nothing was ever loaded.
+                C_ValutaB = 0
                 If Not IsDBNull(!Idvaluta.Value) Then C_ValutaB = !Idvaluta.Value
                 ' The account counts as foreign when its group code ends in ".2" or its currency
                 ' id is above 1001.
@@ -349,7 +352,7 @@ Errori:
                 cn.Execute(sql)
             End If
 
-            C_CBI.Focus()
+            C_CBI1.Focus()
         End If
     End Sub
     Private Sub CCorr_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CCorr.Enter
