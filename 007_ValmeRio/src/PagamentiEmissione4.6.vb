@@ -135,9 +135,9 @@ Partial Friend Class PagamentiEmissione4
     End Sub
 	
 	Private Sub ComboSede_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ComboSede.Enter
-		' Entering the box resets C_sedeCom to the project's office for ids above 10000000. This
-		' overrides an office picked earlier, but the displayed text is not refreshed here.
-		If C_progR > 10000000 Then
+		' Entering the box sets C_sedeCom to the project's office for ids above 10000000 only when
+		' no office is set yet, so an office picked earlier is kept.
+		If C_progR > 10000000 AndAlso IsNothing.IsNt(C_sedeCom) Then
 			C_sedeCom = Funzioni.Sede_progetto(C_progR)
 			Me.Cursor = System.Windows.Forms.Cursors.Default
 		End If
