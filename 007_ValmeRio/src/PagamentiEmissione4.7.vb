@@ -61,7 +61,7 @@ Partial Class PagamentiEmissione4
         sql = sql & vbCrLf & " Where Emetti = 1"
         sql = sql & vbCrLf & " AND Manuale = 2"
         sql = sql & vbCrLf & " And NumeroDistinta = " & C_numerodistinta
-        sql = sql & vbCrLf & " And BS.idBanca=" & C_BancaFiltra
+        sql = sql & vbCrLf & " And FEPT.IDBanca=" & C_BancaFiltra
         ' The date filter comes from the grid row at PosDgv2, not from TextBox2.
         sql = sql & vbCrLf & " And DataPresentazione = " & StringaData(DataGrid2.Rows.Item(PosDgv2).Cells("DataPresentazione").Value)
         sql = sql & vbCrLf & "GROUP BY "
@@ -100,8 +100,8 @@ Partial Class PagamentiEmissione4
         End With
 
         Azzera()
-        ' From here on, an error shows its message, logs the last SQL and resumes at the next
-        ' statement. Later steps still run after a failure.
+        ' From here on, an error shows its message, logs the last SQL and stops the emission.
+        ' Later steps do not run after a failure.
         On Error GoTo ErroriEmissioneDistinta
         ' Id_Distinta drives the account-code updates after the batch is saved.
         Id_Distinta = C_numerodistinta
@@ -138,10 +138,10 @@ Partial Class PagamentiEmissione4
                 .MoveFirst()
                 Dim records As Integer = .RecordCount
 
-                ' Taken from the first grouped row. These values, not the typed date, are passed
-                ' to SalvataggioDistinta.
+                ' The batch number is taken from the first grouped row. It and the typed date are
+                ' passed to SalvataggioDistinta.
                 Numerodistinta = .Fields("NumeroDistinta").Value
-                datapresentazione = .Fields("datapresentazione").Value
+                datapresentazione = CDate(TextBox2.Text)
                 .Close()
             End With
         End With
@@ -183,7 +183,7 @@ Partial Class PagamentiEmissione4
             Dim Numeropagamento As Integer
             Dim C_fornitori As String = ""
             Do While Not .EOF
-                Numeropagamento = .Fields("NumeroPagamento").Value
+                Numeropagamento = If(IsDBNull(.Fields("NumeroPagamento").Value), F_NumeroPagamento(), .Fields("NumeroPagamento").Value)
                 If IsNt(C_numeropagamento) = True Then
                     If IsNt(Numeropagamento) = True Then
                         Numeropagamento = F_NumeroPagamento()
@@ -196,7 +196,7 @@ Partial Class PagamentiEmissione4
                 ' When the project or site of competence differs from the previous row, the number
                 ' is read again from the row and the new pair is remembered.
                 If Not (C_progetto = .Fields("idprogettoRendiconto").Value) Or Not (C_sedecompetenza = .Fields("idSedeCompetenza").Value) Then
-                    Numeropagamento = .Fields("NumeroPagamento").Value
+                    Numeropagamento = If(IsDBNull(.Fields("NumeroPagamento").Value), F_NumeroPagamento(), .Fields("NumeroPagamento").Value)
                     If IsNt(Numeropagamento) = True Then
                         Numeropagamento = F_NumeroPagamento()
                     End If
@@ -210,8 +210,7 @@ Partial Class PagamentiEmissione4
                 End If
                 .Fields("NumeroPagamento").Value = Numeropagamento
                 .Fields("NumeroDistinta").Value = Numerodistinta
-                ' Each record gets the typed date text, while the batch is saved with the date
-                ' read from the grouped query.
+                ' Each record gets the typed date text, the same date the batch is saved with.
                 .Fields("Datapresentazione").Value = TextBox2.Text
                 .Fields("DataFattura").Value = Today
                 .Fields("Note").Value = "Invio Fondi"
@@ -289,6 +288,10 @@ Exit Sub
 ErroriEmissioneDistinta:
         MsgBox(Err.Description)
         SalvaInTxtComando(sql)
-        Resume Next
+        If rrcd0.State = ObjectStateEnum.adStateOpen Then
+            If rrcd0.EditMode <> EditModeEnum.adEditNone Then rrcd0.CancelUpdate()
+            rrcd0.Close()
+        End If
+        Exit Sub
     End Sub
 End Class
