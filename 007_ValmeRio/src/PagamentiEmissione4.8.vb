@@ -18,9 +18,9 @@ Partial Friend Class PagamentiEmissione4
 	Private Sub SalvataggioDistinta(ByVal NrDistinta As Integer, ByVal DataDistinta As Date)
 		
 		' Resume Next in L0 shows the error, writes the failing SQL with SalvaInTxtComando, and
-		' carries on with the next statement. So the DELETE and the renumbering still run after a
-		' failed INSERT.
-		On Error GoTo L0
+		' carries on with the next statement. A failed INSERT goes to L1 instead, which shows the
+		' error, writes the SQL and leaves, so the DELETE and the renumbering do not run.
+		On Error GoTo L1
 		
 		SQL = "INSERT INTO FornitoriEmettiPagamenti (  "
 		SQL = SQL & vbCrLf & " IdScadenziario   "
@@ -235,11 +235,12 @@ Partial Friend Class PagamentiEmissione4
 			
 		End If
 		cn.Execute(SQL)
+		On Error GoTo L0
 		
 		
 		SQL = "DELETE   FROM FornitoriPreparaPagamentiManServer"
 		SQL = SQL & vbCrLf & " Where Emetti = 1"
-		If P_Sepa Then SQL = SQL & vbCrLf & " and (sepa=1)"
+		If P_Sepa Then SQL = SQL & vbCrLf & " and (sepa=1) and idvaluta = 1001"
 		If P_euro Then SQL = SQL & vbCrLf & " and idvaluta = 1001"
 		If P_Estero Then SQL = SQL & vbCrLf & " and Estero = 1"
 		SQL = SQL & vbCrLf & " And NumeroDistinta = " & NrDistinta
@@ -264,6 +265,10 @@ L0:
 		MsgBox(Err.Description)
 		SalvaInTxtComando(SQL)
 		Resume Next
+L1: 
+		MsgBox(Err.Description)
+		SalvaInTxtComando(SQL)
+		Exit Sub
 	End Sub
 	
 	
@@ -511,12 +516,12 @@ L0:
 				
 				' Two decimals, no thousands separator, using the decimal sign of the current
 				' culture; for example 1234.5 is shown as 1234.50.
-				Importo.Text = FormatNumber(ImportoConVirgola, 2, TriState.False)
+				Importo.Text = FormatNumber(ImportoConVirgola, 2, TriState.True, TriState.UseDefault, TriState.False)
 				
 				' For currency 1001 the same figure is mirrored into ImportoVal, so both amount
 				' fields agree.
 				If C_Valuta = 1001 Then
-					ImportoVal.Text = FormatNumber(ImportoConVirgola, 2, TriState.False)
+					ImportoVal.Text = FormatNumber(ImportoConVirgola, 2, TriState.True, TriState.UseDefault, TriState.False)
 					Command2.Focus()
 				End If
 				
@@ -543,12 +548,12 @@ L0:
 				ImportoConVirgola = ImportoVal.Text
 				ControllaVirgola(ImportoConVirgola)
 				
-				ImportoVal.Text = FormatNumber(ImportoConVirgola, 2, TriState.False)
+				ImportoVal.Text = FormatNumber(ImportoConVirgola, 2, TriState.True, TriState.UseDefault, TriState.False)
 				If C_Valuta = 1001 Then
-					Importo.Text = FormatNumber(ImportoConVirgola, 2, TriState.False)
+					Importo.Text = FormatNumber(ImportoConVirgola, 2, TriState.True, TriState.UseDefault, TriState.False)
 					Command2.Focus()
 				ElseIf C_Valuta = C_ValutaB Then 
-					Importo.Text = FormatNumber(ImportoConVirgola, 2, TriState.False)
+					Importo.Text = FormatNumber(ImportoConVirgola, 2, TriState.True, TriState.UseDefault, TriState.False)
 					Command2.Focus()
 					
 				Else
