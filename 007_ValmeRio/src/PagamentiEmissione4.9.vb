@@ -167,7 +167,7 @@ Partial Friend Class PagamentiEmissione4
             Combo1.Text = CaricaValore("Conti", "ContoReport+' '+ NomeConto", "idconto", C_ContoBanca)
 
             If IsNt(TextBox1.Text) Then
-                TextBox3.Text = Today
+                TextBox1.Text = Today
             End If
 
 
