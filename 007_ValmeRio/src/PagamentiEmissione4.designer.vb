@@ -931,7 +931,7 @@ Partial Class PagamentiEmissione4
         Me.DIban.Cursor = System.Windows.Forms.Cursors.IBeam
         Me.DIban.ForeColor = System.Drawing.SystemColors.WindowText
         Me.DIban.Location = New System.Drawing.Point(628, 113)
-        Me.DIban.MaxLength = 27
+        Me.DIban.MaxLength = 34
         Me.DIban.Name = "DIban"
         Me.DIban.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me.DIban.Size = New System.Drawing.Size(302, 20)
