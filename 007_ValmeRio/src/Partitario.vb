@@ -254,7 +254,7 @@ Friend Class Partitario
         ' Balance is received minus paid. For example, 2000 received and 500 paid gives 1500.
         Saldo_euro = Ricevuto_euro - Pagato_euro
 
-        If IsNt(Pagato_euro) = False Then
+        If Ricevuto_euro <> 0 Then
             ' Paid as a percentage of received. For example, 500 / 2000 * 100 shows 25.00.
             PercS_Euro.Text = FormatNumber(Pagato_euro / Ricevuto_euro * 100, 2)
         Else
