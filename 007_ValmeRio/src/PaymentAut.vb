@@ -130,7 +130,7 @@ Friend Class PaymentAut
         ' yearly budget, 8 spent over the project, 9 forecast total, 10 spent in the year. Then 12
         ' to 35 alternate forecast and spent for January to December. Columns 5 and 11 are left
         ' unwritten.
-        Do While rrcd1.EOF = False
+        Do While rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed AndAlso rrcd1.EOF = False
             K = 0
             I = 0
             J = J + 1
@@ -313,7 +313,7 @@ Friend Class PaymentAut
 
         ' Same column layout as the yearly forecast loop, so a change to one loop must be made in
         ' the other.
-        Do While rrcd1.EOF = False
+        Do While rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed AndAlso rrcd1.EOF = False
             K = 0
             I = 0
             J = J + 1
@@ -481,7 +481,7 @@ Friend Class PaymentAut
         rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
 
-        Do While rrcd1.EOF = False
+        Do While rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed AndAlso rrcd1.EOF = False
 
             J = J + 1
             MyXl.Application.Cells(J, 3).Select()
@@ -548,7 +548,7 @@ Friend Class PaymentAut
 
         ' Other C.IV.3 items are labelled by their Sottogruppi and use the same column rules as
         ' the bank rows.
-        Do While rrcd1.EOF = False
+        Do While rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed AndAlso rrcd1.EOF = False
             J = J + 1
             MyXl.Application.Cells(J, 3).Select()
             MyXl.Application.Cells(J, 3).Value = rrcd1.Fields("sottogruppi").Value
@@ -681,7 +681,7 @@ Friend Class PaymentAut
         ' than 51 rows reach row 61 and overwrite its balance cells.
         J = 9
         rrD = 0
-        Do While rrcd1.EOF = False
+        Do While rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed AndAlso rrcd1.EOF = False
             K = 0
             I = 0
             J = J + 1
@@ -759,6 +759,7 @@ Err_Renamed:
                     DataEmissione.SelectionStart = 0
                     DataEmissione.SelectionLength = Len(DataEmissione.Text)
                     DataEmissione.Focus()
+                    GoTo EventExitSub
                 Else
                     DataEmissione.Text = Valore_Data
                 End If
@@ -798,10 +799,9 @@ EventExitSub:
 
         If IsNt(C_Valuta) = False Then
             DCValute.Text = CaricaValore("valute", "descrizione", "id", C_Valuta)
-            ' CDate throws if DataEmissione does not hold a valid date, so a date must be entered
-            ' before a currency is chosen. FormatNumber keeps four decimals, so 1.23456 becomes
-            ' "1.2346", and that rounded rate is what the sheet uses.
-            Tasso.Text = FormatNumber(TassoInforEuro(DCValute.Text, CDate(DataEmissione.Text)), 4)
+            ' The rate is set only when DataEmissione holds a valid date. FormatNumber keeps four
+            ' decimals, so 1.23456 becomes "1.2346", and that rounded rate is what the sheet uses.
+            If IsDate(DataEmissione.Text) Then Tasso.Text = FormatNumber(TassoInforEuro(DCValute.Text, CDate(DataEmissione.Text)), 4)
             Command21.Focus()
         End If
 
@@ -832,7 +832,7 @@ EventExitSub:
 
             If IsNt(C_Valuta) = False Then
                 DCValute.Text = CaricaValore("valute", "descrizione", "id", C_Valuta)
-                Tasso.Text = FormatNumber(TassoInforEuro(DCValute.Text, CDate(DataEmissione.Text)), 4)
+                If IsDate(DataEmissione.Text) Then Tasso.Text = FormatNumber(TassoInforEuro(DCValute.Text, CDate(DataEmissione.Text)), 4)
                 Command21.Focus()
             End If
 
