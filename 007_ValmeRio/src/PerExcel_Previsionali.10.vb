@@ -11,6 +11,7 @@ Partial Module PerExcel_Previsionali
 		Dim RigTot As Double
 		Dim NumeroSedi As Short
 		Dim Rigafondi As Double
+		Dim AnnoRif As Integer
 		GestisciExcel.FocusSheet("SituazioneFondi")
 		Close_rrcd
 		'chiudo tutto
@@ -50,10 +51,11 @@ Partial Module PerExcel_Previsionali
 		' is greater than N-1.
 		sql = sql & vbCrLf & " year(IdDateProroga) >"
 		If AnnoPrev <> 0 Then
-			sql = sql & AnnoPrev - 1
+			AnnoRif = AnnoPrev
 		Else
-			sql = sql & Year(Today) - 1
+			AnnoRif = Year(Today)
 		End If
+		sql = sql & AnnoRif - 1
 		sql = sql & vbCrLf & " order by  Titolobreve"
 		' Project rows start at row 6, below the heading in rows 1-2 and the subtotal rows from
 		' row 3.
@@ -211,7 +213,7 @@ Successivo6:
 
 				RigArr = 0
 				MyXl.Application.Cells(1, 1).Select()
-				MyXl.Application.Cells(1, 1).Value = "Period " & AnnoPrev
+				MyXl.Application.Cells(1, 1).Value = "Period " & AnnoRif
 				MyXl.Application.Cells(2, 1).Value = "AMOUNT IN Euro"
 				' This runs i+1 times, once per collected office, in the order the offices were
 				' found.
@@ -331,13 +333,13 @@ Successivo6:
 						If SiNo <> 0 Then
 							' This runs before the Exp calls below, so the first office's figures
 							' are read after this project's accounts are updated.
-							AggiornaRendiconto(AnnoPrev, 0, .Fields("id").Value)
+							AggiornaRendiconto(AnnoRif, 0, .Fields("id").Value)
 						End If
 						IdP = .Fields("id").Value
 					End If
 
 					Col = 1
-					MyXl.Application.Cells(1, 5).Value = AnnoPrev
+					MyXl.Application.Cells(1, 5).Value = AnnoRif
 					MyXl.Application.Cells(Rig, Col).Select()
 					ApriDbSede.Stringa = .Fields("titolobreve").Value
 					' Both rows of the pair repeat the identifying columns A-E.
@@ -361,11 +363,11 @@ Successivo6:
 					MyXl.Application.Cells(Rig, Col).Value = CaricaValore("elencosedi", "città", "idsede", ArrSedi(RigArr))
 					MyXl.Application.Cells(Rig + 1, Col).Value = CaricaValore("elencosedi", "città", "idsede", ArrSedi(RigArr))
 
-					ExpSaldoLiquidoE(ArrSedi(RigArr), .Fields("id").Value, AnnoPrev)
-					ExpIncassiPrevE(ArrSedi(RigArr), .Fields("id").Value, AnnoPrev)
-					ExpRicevutiPrevE(ArrSedi(RigArr), .Fields("id").Value, AnnoPrev)
-					ExpInviiPrevE(ArrSedi(RigArr), .Fields("id").Value, AnnoPrev)
-					ExpSpesePrevE(ArrSedi(RigArr), .Fields("id").Value, AnnoPrev)
+					ExpSaldoLiquidoE(ArrSedi(RigArr), .Fields("id").Value, AnnoRif)
+					ExpIncassiPrevE(ArrSedi(RigArr), .Fields("id").Value, AnnoRif)
+					ExpRicevutiPrevE(ArrSedi(RigArr), .Fields("id").Value, AnnoRif)
+					ExpInviiPrevE(ArrSedi(RigArr), .Fields("id").Value, AnnoRif)
+					ExpSpesePrevE(ArrSedi(RigArr), .Fields("id").Value, AnnoRif)
 
 					' Each office uses two rows, so the next office starts two rows down.
 					Rig = Rig + 2
@@ -394,6 +396,7 @@ Successivo6:
 			ApriDbSede.Stringa = ApriDbSede.Stringa + ":" + Lettera(i) & RigTot
 			ApriDbSede.Stringa = ApriDbSede.Stringa + ")"
 			MyXl.Application.Cells(4, i).Select()
+			MyXl.Application.Cells(4, i).Value = ApriDbSede.Stringa
 		Next i
 
 		For i = 6 To 66
@@ -402,12 +405,14 @@ Successivo6:
 			ApriDbSede.Stringa = ApriDbSede.Stringa + ":" + Lettera(i) & RigTot
 			ApriDbSede.Stringa = ApriDbSede.Stringa + ")"
 			MyXl.Application.Cells(5, i).Select()
+			MyXl.Application.Cells(5, i).Value = ApriDbSede.Stringa
 		Next i
 
 		Close_rrcd()
 		Exit Sub
 ErrorHandler:
-		Resume Next
+		MsgBox(Err.Description)
+		Close_rrcd()
 
 	End Sub
 
