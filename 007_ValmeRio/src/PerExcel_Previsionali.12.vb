@@ -295,6 +295,7 @@ Partial Module PerExcel_Previsionali
         ' grouping of this variant.
         ssq = ssq & "               (IdProposta = A.IdProposta) "
         ssq = ssq & "               AND (ANNO < A.ANNO) "
+        If IsNt(F_sede) = False Then ssq = ssq & "               AND (idsedecompetenza = " & F_sede & ")"
 
 
         ssq = ssq & "               AND (DescrizioneAttività = A.DescrizioneAttività) "
@@ -327,6 +328,7 @@ Partial Module PerExcel_Previsionali
         ssq = ssq & "           WHERE      "
         ssq = ssq & "               (IdProposta = A.IdProposta) "
         ssq = ssq & "               AND (ANNO < A.ANNO) "
+        If IsNt(F_sede) = False Then ssq = ssq & "               AND (idsedecompetenza = " & F_sede & ")"
 
         ssq = ssq & "               AND (DescrizioneAttività = A.DescrizioneAttività) "
         ssq = ssq & "               AND (IdRisorsa = A.IdRisorsa)"
@@ -358,6 +360,7 @@ Partial Module PerExcel_Previsionali
         ssq = ssq & "           WHERE      "
         ssq = ssq & "               (IdProposta = A.IdProposta) "
         ssq = ssq & "               AND (ANNO > A.ANNO) "
+        If IsNt(F_sede) = False Then ssq = ssq & "               AND (idsedecompetenza = " & F_sede & ")"
 
         ssq = ssq & "               AND (DescrizioneAttività = A.DescrizioneAttività) "
         ssq = ssq & "               AND (IdRisorsa = A.IdRisorsa)"
@@ -387,6 +390,7 @@ Partial Module PerExcel_Previsionali
         ssq = ssq & "           WHERE      "
         ssq = ssq & "               (IdProposta = A.IdProposta) "
         ssq = ssq & "               AND (ANNO > A.ANNO) "
+        If IsNt(F_sede) = False Then ssq = ssq & "               AND (idsedecompetenza = " & F_sede & ")"
 
         ssq = ssq & "               AND (DescrizioneAttività = A.DescrizioneAttività) "
         ssq = ssq & "               AND (IdRisorsa = A.IdRisorsa)"
