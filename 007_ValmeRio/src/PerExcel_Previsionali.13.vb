@@ -141,22 +141,20 @@ Partial Module PerExcel_Previsionali
         ssq += "           ) "
         ssq += " END AS MesiFuturi, "
 
-        ' Here the group's sum is divided by the group's average rate. The earlier and later
-        ' totals instead convert each row at its own rate, so the two disagree when rates vary
-        ' within a group. Example: 100 at rate 2 and 300 at rate 4 give 400 / 3 = 133.33 here, but
-        ' 50 + 75 = 125 in the totals.
-        ssq += " SUM(A.Mese1) / AVG(Tasso) AS Mese1, "
-        ssq += " SUM(A.Mese2) / AVG(Tasso) AS Mese2, "
-        ssq += " SUM(A.Mese3) / AVG(Tasso) AS Mese3, "
-        ssq += " SUM(A.Mese4) / AVG(Tasso) AS Mese4, "
-        ssq += " SUM(A.Mese5) / AVG(Tasso) AS Mese5, "
-        ssq += " SUM(A.Mese6) / AVG(Tasso) AS Mese6, "
-        ssq += " SUM(A.Mese7) / AVG(Tasso) AS Mese7, "
-        ssq += " SUM(A.Mese8) / AVG(Tasso) AS Mese8, "
-        ssq += " SUM(A.Mese9) / AVG(Tasso) AS Mese9, "
-        ssq += " SUM(A.Mese10) / AVG(Tasso) AS Mese10, "
-        ssq += " SUM(A.Mese11) / AVG(Tasso) AS Mese11, "
-        ssq += " SUM(A.Mese12) / AVG(Tasso) AS Mese12"
+        ' Here each row is divided by its own rate before summing, the same way as the earlier
+        ' and later totals, so the two agree when rates vary within a group.
+        ssq += " SUM(A.Mese1 / Tasso) AS Mese1, "
+        ssq += " SUM(A.Mese2 / Tasso) AS Mese2, "
+        ssq += " SUM(A.Mese3 / Tasso) AS Mese3, "
+        ssq += " SUM(A.Mese4 / Tasso) AS Mese4, "
+        ssq += " SUM(A.Mese5 / Tasso) AS Mese5, "
+        ssq += " SUM(A.Mese6 / Tasso) AS Mese6, "
+        ssq += " SUM(A.Mese7 / Tasso) AS Mese7, "
+        ssq += " SUM(A.Mese8 / Tasso) AS Mese8, "
+        ssq += " SUM(A.Mese9 / Tasso) AS Mese9, "
+        ssq += " SUM(A.Mese10 / Tasso) AS Mese10, "
+        ssq += " SUM(A.Mese11 / Tasso) AS Mese11, "
+        ssq += " SUM(A.Mese12 / Tasso) AS Mese12"
 
         ssq += " FROM         "
         ssq += "  PrevisionaleAnno AS A"
@@ -266,10 +264,9 @@ Partial Module PerExcel_Previsionali
         ssq += "               (IdProposta = A.IdProposta) "
         ssq += "               AND (ANNO < A.ANNO) "
 
-        ' With SiNo True the subqueries have no IdRisorsa condition at all. The earlier and later
-        ' totals then cover every funding type of the project, while the monthly columns keep only
-        ' IdRisorsa 1 or 4.
-        If SiNo = False Then ssq += "               AND (IdRisorsa = A.IdRisorsa)"
+        ' With SiNo True the subqueries keep only IdRisorsa 1 or 4, the same funding types as the
+        ' monthly columns.
+        If SiNo = False Then ssq += "               AND (IdRisorsa = A.IdRisorsa)" Else ssq += "               AND (IdRisorsa = 1 or IdRisorsa = 4)"
 
         If Not IsNothing.IsNt(VariabiliComuni.F_sede) Then ssq += "               AND idsedecompetenza = " & VariabiliComuni.F_sede
         ssq += " GROUP BY "
@@ -299,7 +296,7 @@ Partial Module PerExcel_Previsionali
         ssq += "               (IdProposta = A.IdProposta) "
         ssq += "               AND (ANNO < A.ANNO) "
 
-        If SiNo = False Then ssq += "               AND (IdRisorsa = A.IdRisorsa)"
+        If SiNo = False Then ssq += "               AND (IdRisorsa = A.IdRisorsa)" Else ssq += "               AND (IdRisorsa = 1 or IdRisorsa = 4)"
         If Not IsNothing.IsNt(VariabiliComuni.F_sede) Then ssq += "               AND idsedecompetenza = " & VariabiliComuni.F_sede
         ssq += " GROUP BY "
         ssq += "           IdProposta "
@@ -327,7 +324,7 @@ Partial Module PerExcel_Previsionali
         ssq += "               (IdProposta = A.IdProposta) "
         ssq += "               AND (ANNO > A.ANNO) "
 
-        If SiNo = False Then ssq += "               AND (IdRisorsa = A.IdRisorsa)"
+        If SiNo = False Then ssq += "               AND (IdRisorsa = A.IdRisorsa)" Else ssq += "               AND (IdRisorsa = 1 or IdRisorsa = 4)"
         If Not IsNothing.IsNt(VariabiliComuni.F_sede) Then ssq += "               AND idsedecompetenza = " & VariabiliComuni.F_sede
         ssq += " GROUP BY "
         ssq += "           IdProposta "
@@ -354,7 +351,7 @@ Partial Module PerExcel_Previsionali
         ssq += "               (IdProposta = A.IdProposta) "
         ssq += "               AND (ANNO > A.ANNO) "
 
-        If SiNo = False Then ssq += "               AND (IdRisorsa = A.IdRisorsa)"
+        If SiNo = False Then ssq += "               AND (IdRisorsa = A.IdRisorsa)" Else ssq += "               AND (IdRisorsa = 1 or IdRisorsa = 4)"
         If Not IsNothing.IsNt(VariabiliComuni.F_sede) Then ssq += "               AND idsedecompetenza = " & VariabiliComuni.F_sede
         ssq += " GROUP BY "
         ssq += "           IdProposta "
@@ -362,18 +359,18 @@ Partial Module PerExcel_Previsionali
         ssq += "           ) "
         ssq += " END AS MesiFuturi, "
 
-        ssq += " SUM(A.Mese1) / AVG(Tasso) AS Mese1, "
-        ssq += " SUM(A.Mese2) / AVG(Tasso) AS Mese2, "
-        ssq += " SUM(A.Mese3) / AVG(Tasso) AS Mese3, "
-        ssq += " SUM(A.Mese4) / AVG(Tasso) AS Mese4, "
-        ssq += " SUM(A.Mese5) / AVG(Tasso) AS Mese5, "
-        ssq += " SUM(A.Mese6) / AVG(Tasso) AS Mese6, "
-        ssq += " SUM(A.Mese7) / AVG(Tasso) AS Mese7, "
-        ssq += " SUM(A.Mese8) / AVG(Tasso) AS Mese8, "
-        ssq += " SUM(A.Mese9) / AVG(Tasso) AS Mese9, "
-        ssq += " SUM(A.Mese10) / AVG(Tasso) AS Mese10, "
-        ssq += " SUM(A.Mese11) / AVG(Tasso) AS Mese11, "
-        ssq += " SUM(A.Mese12) / AVG(Tasso) AS Mese12"
+        ssq += " SUM(A.Mese1 / Tasso) AS Mese1, "
+        ssq += " SUM(A.Mese2 / Tasso) AS Mese2, "
+        ssq += " SUM(A.Mese3 / Tasso) AS Mese3, "
+        ssq += " SUM(A.Mese4 / Tasso) AS Mese4, "
+        ssq += " SUM(A.Mese5 / Tasso) AS Mese5, "
+        ssq += " SUM(A.Mese6 / Tasso) AS Mese6, "
+        ssq += " SUM(A.Mese7 / Tasso) AS Mese7, "
+        ssq += " SUM(A.Mese8 / Tasso) AS Mese8, "
+        ssq += " SUM(A.Mese9 / Tasso) AS Mese9, "
+        ssq += " SUM(A.Mese10 / Tasso) AS Mese10, "
+        ssq += " SUM(A.Mese11 / Tasso) AS Mese11, "
+        ssq += " SUM(A.Mese12 / Tasso) AS Mese12"
 
         ssq += " FROM         "
         ssq += "  PrevisionaleAnno AS A"
@@ -486,7 +483,7 @@ Partial Module PerExcel_Previsionali
         ' list IdConto. It also keeps other accounts' amounts out of the total.
         ssq += "               AND (Idconto = A.idconto) "
 
-        If SiNo = False Then ssq += "               AND (IdRisorsa = A.IdRisorsa)"
+        If SiNo = False Then ssq += "               AND (IdRisorsa = A.IdRisorsa)" Else ssq += "               AND (IdRisorsa = 1 or IdRisorsa = 4)"
         If Not IsNothing.IsNt(VariabiliComuni.F_sede) Then ssq += "               AND idsedecompetenza = " & VariabiliComuni.F_sede
 
         ssq += " GROUP BY "
@@ -515,7 +512,7 @@ Partial Module PerExcel_Previsionali
         ssq += "               AND (ANNO < A.ANNO) "
         ssq += "               AND (Idconto = A.idconto) "
 
-        If SiNo = False Then ssq += "               AND (IdRisorsa = A.IdRisorsa)"
+        If SiNo = False Then ssq += "               AND (IdRisorsa = A.IdRisorsa)" Else ssq += "               AND (IdRisorsa = 1 or IdRisorsa = 4)"
         If Not IsNothing.IsNt(VariabiliComuni.F_sede) Then ssq += "               AND idsedecompetenza = " & VariabiliComuni.F_sede
 
         ssq += " GROUP BY "
@@ -546,7 +543,7 @@ Partial Module PerExcel_Previsionali
         ssq += "               AND (ANNO > A.ANNO) "
         ssq += "               AND (Idconto = A.idconto) "
 
-        If SiNo = False Then ssq += "               AND (IdRisorsa = A.IdRisorsa)"
+        If SiNo = False Then ssq += "               AND (IdRisorsa = A.IdRisorsa)" Else ssq += "               AND (IdRisorsa = 1 or IdRisorsa = 4)"
         If Not IsNothing.IsNt(VariabiliComuni.F_sede) Then ssq += "               AND idsedecompetenza = " & VariabiliComuni.F_sede
         ssq += " GROUP BY "
         ssq += "           IdProposta "
@@ -574,7 +571,7 @@ Partial Module PerExcel_Previsionali
         ssq += "               AND (ANNO > A.ANNO) "
         ssq += "               AND (Idconto = A.idconto) "
 
-        If SiNo = False Then ssq += "               AND (IdRisorsa = A.IdRisorsa)"
+        If SiNo = False Then ssq += "               AND (IdRisorsa = A.IdRisorsa)" Else ssq += "               AND (IdRisorsa = 1 or IdRisorsa = 4)"
         If Not IsNothing.IsNt(VariabiliComuni.F_sede) Then ssq += "               AND idsedecompetenza = " & VariabiliComuni.F_sede
         ssq += " GROUP BY "
         ssq += "           IdProposta "
