@@ -161,9 +161,9 @@ Partial Module PerExcel_Previsionali
         MyXl.Application.Cells(8, 6).Select()
         ' Closing balance for the column: rows 2 to 6 summed, minus row 7 ("Oneri progetto"). For
         ' example, F8 = SUM(F2:F6) - F7. Rows 9 and 10 are outside this sum.
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[-6]C:R[-2]C)-R[-1]C"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[-6]C:R[-2]C)-R[-1]C"
         MyXl.Application.Cells(8, 7).Select()
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[-6]C:R[-2]C)-R[-1]C"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[-6]C:R[-2]C)-R[-1]C"
         ' Column pairs: forecast in the even column i+2, actual in the odd column i+3. Month 1
         ' uses H/I (8/9) and month 12 uses AD/AE (30/31). The loop leaves i = 30, so the trailing
         ' pair is AF/AG (32/33).
@@ -198,9 +198,9 @@ Partial Module PerExcel_Previsionali
             MyXl.Application.Cells(10, i + 3).Value = F_DebitiCrediti(Mdatat, F_sede, False, False, 0.0#)
 
             MyXl.Application.Cells(8, i + 2).Select()
-            MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[-6]C:R[-2]C)-R[-1]C"
+            MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[-6]C:R[-2]C)-R[-1]C"
             MyXl.Application.Cells(8, i + 3).Select()
-            MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[-6]C:R[-2]C)-R[-1]C"
+            MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[-6]C:R[-2]C)-R[-1]C"
             i = i + 2
         Next
 
@@ -223,9 +223,9 @@ Partial Module PerExcel_Previsionali
         MyXl.Application.Cells(4, i + 3).Value = 0
 
         MyXl.Application.Cells(8, i + 2).Select()
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[-6]C:R[-2]C)-R[-1]C"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[-6]C:R[-2]C)-R[-1]C"
         MyXl.Application.Cells(8, i + 3).Select()
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[-6]C:R[-2]C)-R[-1]C"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[-6]C:R[-2]C)-R[-1]C"
 
         ' Error trapping is switched off here, so a failure opening the project query reaches the
         ' caller instead of being skipped.
@@ -531,18 +531,18 @@ Partial Module PerExcel_Previsionali
 
                 MeseInizio = Month(dAtt.Fields("DataInizio").Value)
                 MeseFine = Month(dAtt.Fields("DataFine").Value)
-                i = 7
+                i = 5 + 2 * MeseInizio
                 ' One value per month from MeseInizio to MeseFine. If DataFine falls in a later
                 ' year with an earlier month number, MeseFine < MeseInizio and nothing is written
                 ' for that row.
                 For qt = MeseInizio To MeseFine
 
-                    ' i starts at 7 and advances twice per month, so values land in the even
-                    ' (forecast) columns from H onward.
+                    ' i starts two columns per month before MeseInizio's pair and advances twice per
+                    ' month, so values land in the even (forecast) column of their own month.
                     i = i + 1
                     '                    evidenzio le celle
                     If dAtt.Fields("IdValuta").Value > 1001 Then
-                        .Cells(j, i).Value = (dAtt.Fields("ValMensile").Value / TassoInforEuro(dAtt.Fields("IdValuta").Value, DateSerial(Year(dAtt.Fields("DataInizio").Value), Month(dAtt.Fields("DataInizio").Value) + MeseInizio, 0))) * -1
+                        .Cells(j, i).Value = (dAtt.Fields("ValMensile").Value / TassoInforEuro(dAtt.Fields("IdValuta").Value, DateSerial(Year(dAtt.Fields("DataInizio").Value), qt + 1, 0))) * -1
 
 
                     Else
@@ -573,99 +573,99 @@ Partial Module PerExcel_Previsionali
 
         xlSheet.Range("F7").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[5]C:R[" & j - 7 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[5]C:R[" & j - 7 & "]C)"
         xlSheet.Range("G7").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[5]C:R[" & j - 7 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[5]C:R[" & j - 7 & "]C)"
 
         xlSheet.Range("H7").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[5]C:R[" & j - 7 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[5]C:R[" & j - 7 & "]C)"
 
         xlSheet.Range("I7").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[5]C:R[" & j - 7 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[5]C:R[" & j - 7 & "]C)"
 
         xlSheet.Range("J7").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[5]C:R[" & j - 7 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[5]C:R[" & j - 7 & "]C)"
 
 
         xlSheet.Range("K7").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[5]C:R[" & j - 7 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[5]C:R[" & j - 7 & "]C)"
         xlSheet.Range("L7").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[5]C:R[" & j - 7 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[5]C:R[" & j - 7 & "]C)"
         xlSheet.Range("M7").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[5]C:R[" & j - 7 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[5]C:R[" & j - 7 & "]C)"
 
         xlSheet.Range("N7").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[5]C:R[" & j - 7 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[5]C:R[" & j - 7 & "]C)"
 
         xlSheet.Range("O7").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[5]C:R[" & j - 7 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[5]C:R[" & j - 7 & "]C)"
         xlSheet.Range("P7").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[5]C:R[" & j - 7 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[5]C:R[" & j - 7 & "]C)"
         xlSheet.Range("Q7").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[5]C:R[" & j - 7 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[5]C:R[" & j - 7 & "]C)"
 
         xlSheet.Range("R7").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[5]C:R[" & j - 7 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[5]C:R[" & j - 7 & "]C)"
         xlSheet.Range("S7").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[5]C:R[" & j - 7 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[5]C:R[" & j - 7 & "]C)"
         xlSheet.Range("T7").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[5]C:R[" & j - 7 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[5]C:R[" & j - 7 & "]C)"
         xlSheet.Range("U7").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[5]C:R[" & j - 7 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[5]C:R[" & j - 7 & "]C)"
         xlSheet.Range("V7").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[5]C:R[" & j - 7 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[5]C:R[" & j - 7 & "]C)"
         xlSheet.Range("W7").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[5]C:R[" & j - 7 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[5]C:R[" & j - 7 & "]C)"
         xlSheet.Range("X7").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[5]C:R[" & j - 7 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[5]C:R[" & j - 7 & "]C)"
         xlSheet.Range("Y7").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[5]C:R[" & j - 7 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[5]C:R[" & j - 7 & "]C)"
         xlSheet.Range("Z7").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[5]C:R[" & j - 7 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[5]C:R[" & j - 7 & "]C)"
 
         xlSheet.Range("AA7").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[5]C:R[" & j - 7 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[5]C:R[" & j - 7 & "]C)"
 
 
         xlSheet.Range("AB7").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[5]C:R[" & j - 7 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[5]C:R[" & j - 7 & "]C)"
         xlSheet.Range("AC7").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[5]C:R[" & j - 7 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[5]C:R[" & j - 7 & "]C)"
         xlSheet.Range("AD7").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[5]C:R[" & j - 7 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[5]C:R[" & j - 7 & "]C)"
         xlSheet.Range("AE7").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[5]C:R[" & j - 7 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[5]C:R[" & j - 7 & "]C)"
         xlSheet.Range("AF7").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[5]C:R[" & j - 7 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[5]C:R[" & j - 7 & "]C)"
         xlSheet.Range("AG7").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[5]C:R[" & j - 7 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[5]C:R[" & j - 7 & "]C)"
         ' Rows 2 to 10 are re-styled bold at size 9 after all values are in. Row 8, the closing
         ' balance, gets its own shading.
         MyXl.Application.Rows("2:10").Select()
