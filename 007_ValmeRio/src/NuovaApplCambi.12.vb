@@ -43,17 +43,17 @@ Partial Module NuovaApplCambi
         End If
 
         ' Errors here reach the caller, because errore1 is only armed later. If no entries match,
-        ' the Min and Max values come back Null and cannot be assigned to a Date.
+        ' the Min and Max values come back Null and the period stays as passed.
         With rrcd1
             .Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic, -1)
 
             ' The period is only ever widened, never narrowed. For example, a requested start of 1
             ' Apr with an earliest report date of 17 Feb becomes 17 Feb.
-            Anno = .Fields("MinDataBil").Value
+            Anno = If(IsDBNull(.Fields("MinDataBil").Value), InizioPeriodo, .Fields("MinDataBil").Value)
             If Anno < InizioPeriodo Then InizioPeriodo = Anno
-            Anno = .Fields("MinDataReport").Value
+            Anno = If(IsDBNull(.Fields("MinDataReport").Value), InizioPeriodo, .Fields("MinDataReport").Value)
             If Anno < InizioPeriodo Then InizioPeriodo = Anno
-            Anno = .Fields("MinDataDoc").Value
+            Anno = If(IsDBNull(.Fields("MinDataDoc").Value), InizioPeriodo, .Fields("MinDataDoc").Value)
             If Anno < InizioPeriodo Then InizioPeriodo = Anno
             ' Rate rows start on a month's first day, so the start is moved back to day 1 (17 Feb
             ' becomes 1 Feb). Without this, February's rate would fall outside the BETWEEN
@@ -61,11 +61,11 @@ Partial Module NuovaApplCambi
             InizioPeriodo = DateSerial(Year(InizioPeriodo), Month(InizioPeriodo), 1)
 
 
-            Anno = .Fields("DataBil").Value
+            Anno = If(IsDBNull(.Fields("DataBil").Value), FinePeriodo, .Fields("DataBil").Value)
             If Anno > FinePeriodo Then FinePeriodo = Anno
-            Anno = .Fields("DataReport").Value
+            Anno = If(IsDBNull(.Fields("DataReport").Value), FinePeriodo, .Fields("DataReport").Value)
             If Anno > FinePeriodo Then FinePeriodo = Anno
-            Anno = .Fields("DataDoc").Value
+            Anno = If(IsDBNull(.Fields("DataDoc").Value), FinePeriodo, .Fields("DataDoc").Value)
             If Anno > FinePeriodo Then FinePeriodo = Anno
 
             .Close()

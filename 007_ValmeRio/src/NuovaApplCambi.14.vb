@@ -45,15 +45,15 @@ Partial Module NuovaApplCambi
             .Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
             ' The widening only ever moves InizioPeriodo earlier and FinePeriodo later, never the
             ' other way. The passed period is always kept as a minimum.
-            Finesp = .Fields("MinDataBil").Value
+            Finesp = If(IsDBNull(.Fields("MinDataBil").Value), InizioPeriodo, .Fields("MinDataBil").Value)
             If Finesp < InizioPeriodo Then
                 InizioPeriodo = Finesp
             End If
-            Finesp = .Fields("MinDataReport").Value
+            Finesp = If(IsDBNull(.Fields("MinDataReport").Value), InizioPeriodo, .Fields("MinDataReport").Value)
             If Finesp < InizioPeriodo Then
                 InizioPeriodo = Finesp
             End If
-            Finesp = .Fields("MinDataDoc").Value
+            Finesp = If(IsDBNull(.Fields("MinDataDoc").Value), InizioPeriodo, .Fields("MinDataDoc").Value)
             If Finesp < InizioPeriodo Then
                 InizioPeriodo = Finesp
             End If
@@ -61,15 +61,15 @@ Partial Module NuovaApplCambi
             ' becomes day 1 of that month. Rate rows beginning on the first of that month then
             ' pass the BETWEEN filters below.
             InizioPeriodo = DateSerial(Year(CDate(InizioPeriodo)), Month(CDate(InizioPeriodo)), 1)
-            Finesp = .Fields("DataBil").Value
+            Finesp = If(IsDBNull(.Fields("DataBil").Value), FinePeriodo, .Fields("DataBil").Value)
             If Finesp > FinePeriodo Then
                 FinePeriodo = Finesp
             End If
-            Finesp = .Fields("DataReport").Value
+            Finesp = If(IsDBNull(.Fields("DataReport").Value), FinePeriodo, .Fields("DataReport").Value)
             If Finesp > FinePeriodo Then
                 FinePeriodo = Finesp
             End If
-            Finesp = .Fields("DataDoc").Value
+            Finesp = If(IsDBNull(.Fields("DataDoc").Value), FinePeriodo, .Fields("DataDoc").Value)
             If Finesp > FinePeriodo Then
                 FinePeriodo = Finesp
             End If

@@ -154,11 +154,11 @@ Partial Module NuovaApplCambi
         rst1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         Dim appData As Date
         If Not rst1.EOF Then
-            appData = rst1.Fields("Inizio").Value
+            appData = If(IsDBNull(rst1.Fields("Inizio").Value), Inizio, rst1.Fields("Inizio").Value)
             If Not IsNt(C_Progetto) And appData < Inizio Then
                 Inizio = rst1.Fields("Inizio").Value
             End If
-            appData = rst1.Fields("Fine").Value
+            appData = If(IsDBNull(rst1.Fields("Fine").Value), Fine, rst1.Fields("Fine").Value)
             If appData > Fine Then
                 Fine = rst1.Fields("Fine").Value
             End If
