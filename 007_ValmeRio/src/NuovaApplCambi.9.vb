@@ -66,7 +66,9 @@ Partial Module NuovaApplCambi
             If Not IsDate(FineP) Then Exit Sub
         End If
         ' The start is moved back to the first of its month, so that monthly rows starting on day
-        ' 1 fall inside BETWEEN. For example, the 15th of March becomes the 1st of March.
+        ' 1 fall inside BETWEEN. For example, the 15th of March becomes the 1st of March. The
+        ' entries are still taken from the start given (InizioMov).
+        Dim InizioMov As Date = Inizio
         Inizio = DateSerial(Year(Inizio), Month(Inizio), 1)
 
         'azzero il contenuto della tabella CambiaDiretto in base all'inizio Fine del range
@@ -580,7 +582,7 @@ Partial Module NuovaApplCambi
         sql += vbCrLf & " AND IdValutaR = " & IdDest
         sql += vbCrLf & " )"
         sql += vbCrLf & " =0"
-        sql += vbCrLf & " AND (DataTransazione between " & StringaData(Inizio) & " And " & StringaData(Fine) & " ) "
+        sql += vbCrLf & " AND (DataTransazione between " & StringaData(InizioMov) & " And " & StringaData(Fine) & " ) "
         If Not IsNothing.IsNt(C_sede) Then
             sql += vbCrLf & " and (idsedecompetenza = " & C_sede
             sql += vbCrLf & " Or idsedeamm = " & C_sede
@@ -620,7 +622,7 @@ Partial Module NuovaApplCambi
             End If
         End If
 
-        sql += vbCrLf & " AND DataTransazione between " & StringaData(Inizio) & " AND " & StringaData(Fine)
+        sql += vbCrLf & " AND DataTransazione between " & StringaData(InizioMov) & " AND " & StringaData(Fine)
         cn.Execute(sql)
 
 
@@ -646,7 +648,7 @@ Partial Module NuovaApplCambi
             End If
         End If
 
-        sql += vbCrLf & " AND DataTransazione between " & StringaData(Inizio) & " AND " & StringaData(Fine)
+        sql += vbCrLf & " AND DataTransazione between " & StringaData(InizioMov) & " AND " & StringaData(Fine)
         cn.Execute(sql)
 
         'aa)QUI AVERE da intero a ibidi
@@ -671,13 +673,13 @@ Partial Module NuovaApplCambi
             End If
         End If
 
-        sql += vbCrLf & " AND DataTransazione between " & StringaData(Inizio) & " AND " & StringaData(Fine)
+        sql += vbCrLf & " AND DataTransazione between " & StringaData(InizioMov) & " AND " & StringaData(Fine)
         cn.Execute(sql)
 
         ' Rounding to 2 decimals is done in a separate step, after both divisions, over the whole
         ' range and scope.
         sql = " UPDATE " & NomeContabilità & " Set DareBLoco = Round(DareBLoco,2) "
-        sql += vbCrLf & " WHERE   DataTransazione between " & StringaData(Inizio) & " AND " & StringaData(Fine)
+        sql += vbCrLf & " WHERE   DataTransazione between " & StringaData(InizioMov) & " AND " & StringaData(Fine)
         If Not IsNothing.IsNt(C_sede) Then
             sql += vbCrLf & " and (idsedecompetenza = " & C_sede
             sql += vbCrLf & " Or idsedeamm = " & C_sede
@@ -696,7 +698,7 @@ Partial Module NuovaApplCambi
         cn.Execute(sql)
 
         sql = " UPDATE " & NomeContabilità & " Set AvereBLoco = Round(AvereBLoco,2) "
-        sql += vbCrLf & " WHERE  DataTransazione between " & StringaData(Inizio) & " AND " & StringaData(Fine)
+        sql += vbCrLf & " WHERE  DataTransazione between " & StringaData(InizioMov) & " AND " & StringaData(Fine)
         If Not IsNothing.IsNt(C_sede) Then
             sql += vbCrLf & " and (idsedecompetenza = " & C_sede
             sql += vbCrLf & " Or idsedeamm = " & C_sede
@@ -715,7 +717,7 @@ Partial Module NuovaApplCambi
         cn.Execute(sql)
         'qui giro gli inserimenti di  PrimaNota in Euro nella stessa valuta di Primanota
         sql = " UPDATE " & NomeContabilità & " Set DareBLoco = ImportoDepositi, AvereBLoco= ImportoPrelievi, TassoBil = 1 "
-        sql += vbCrLf & " WHERE DataTransazione between " & StringaData(Inizio) & " AND " & StringaData(Fine)
+        sql += vbCrLf & " WHERE DataTransazione between " & StringaData(InizioMov) & " AND " & StringaData(Fine)
         If Not IsNothing.IsNt(C_sede) Then
             sql += vbCrLf & " and (idsedecompetenza = " & C_sede
             sql += vbCrLf & " Or idsedeamm = " & C_sede
@@ -737,7 +739,7 @@ Partial Module NuovaApplCambi
 
         'qui allineo circolo virtuoso di scambi
         sql = " UPDATE " & NomeContabilità & " Set TassoBil = 1  "
-        sql += vbCrLf & " WHERE   DataTransazione between " & StringaData(Inizio) & " AND " & StringaData(Fine)
+        sql += vbCrLf & " WHERE   DataTransazione between " & StringaData(InizioMov) & " AND " & StringaData(Fine)
         If Not IsNothing.IsNt(C_sede) Then
             sql += vbCrLf & " and (idsedecompetenza = " & C_sede
             sql += vbCrLf & " Or idsedeamm = " & C_sede
