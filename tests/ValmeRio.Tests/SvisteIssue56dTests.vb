@@ -1,0 +1,55 @@
+Imports System.Windows.Forms
+Imports Xunit
+
+''' <summary>
+''' Slips of issue 56 in the supplier payments: the list to prepare (PagamentiEmissione) and the
+''' batch's supplier grid (PagamentiEmissione2, as PagamentiDistintaModifica opens it).
+''' </summary>
+Public Class SvisteIssue56dTests
+    Inherits Contabilita
+    Implements IClassFixture(Of Azienda)
+
+    Public Sub New(ditta As Azienda)
+        MyBase.New(ditta)
+        Azienda.Campo("AbilitazioneUtente", "AB_EmettiPagamenti") = True
+    End Sub
+
+    ''' <summary>An instalment already issued in a batch (Emetti = 1) that is still in this
+    ''' computer's working table stays blocked when the list opens again (the release of the working
+    ''' table ran after the block and freed it, so it could be paid twice).</summary>
+    <Fact>
+    Public Sub LaRataEmessaRestaBloccataRiaprendoLaLista()
+        Dim tabella = "FornitoriPreparaPagamenti" & CStr(Azienda.Campo("ApriDbSede", "NomePc"))
+        Azienda.Sql(Ditta.Db, "create table " & tabella & " (IdScadenziario int)")
+        Azienda.Sql(Ditta.Db, "insert into fornitoripagamenti (IdFornitore, ImportoPagamento, ImportoPagato, Bloccata) values (56, 80, 0, 0)")
+        Dim id = CInt(Azienda.Sql(Ditta.Db, "select max(ID) from fornitoripagamenti").Rows(0)(0))
+        Azienda.Sql(Ditta.Db, "insert into " & tabella & " (IdScadenziario) values (@p0)", id)
+        Azienda.Sql(Ditta.Db, "insert into FornitoriEmettiPagamenti (NumeroDistinta, IdScadenziario, IdFornitore, ImportoPagamento, Emetti, Pagato, Presentata) values (560, @p0, 56, 80, 1, 0, 0)", id)
+        Apri("PagamentiEmissione")
+        Assert.True(CBool(Azienda.Sql(Ditta.Db, "select Bloccata from fornitoripagamenti where ID = @p0", id).Rows(0)(0)))
+    End Sub
+
+    ''' <summary>In the batch's supplier grid the account number and the CIN typed are saved as
+    ''' typed, leading zeros kept: 000099 and X, not 99 and not an empty text (the numeric round
+    ''' trip dropped the zeros, and the CIN column, named CIN, was tested as "cin").</summary>
+    <Fact>
+    Public Sub ContoECinDelFornitoreSiSalvanoComeScritti()
+        Azienda.Sql(Ditta.Db, "insert into contatti (IdContatto, NomeSocietà, CCORRENTE, cin) values (57, @p0, '11', 'A')", "Fornitore 57")
+        Azienda.Sql(Ditta.Db, "insert into FornitoriEmettiPagamenti (NumeroDistinta, IdFornitore, IDBanca, IdValuta, ImportoPagamento, Emetti, Pagato, Presentata) values (570, 57, 100, 1001, 50, 1, 0, 0)")
+        Clic(Apri("Avvio_Scadenziario"), "Command14")
+        Dim d = Azienda.Maschera("PagamentiDistintaModifica")
+        Dim g = CType(Controllo(d, "DataGrid1"), DataGridView)
+        g.CurrentCell = g.Rows.Cast(Of DataGridViewRow).First(Function(r) CInt(r.Cells("NumeroDistinta").Value) = 570).Cells("NumeroDistinta")
+        Azienda.Evento(g, "OnDoubleClick", EventArgs.Empty)
+        Clic(d, "Command2")
+        Dim g3 = CType(Controllo(Azienda.Maschera("PagamentiEmissione2"), "DataGrid3"), DataGridView)
+        For Each valore In {New String() {"CCORRENTE", "000099"}, New String() {"CIN", "X"}}
+            Dim cella = g3.Rows(0).Cells(valore(0))
+            g3.CurrentCell = cella
+            cella.Value = valore(1)
+            Azienda.ModaliChiuse(Sub() Azienda.Evento(g3, "OnCellEndEdit", New DataGridViewCellEventArgs(cella.ColumnIndex, 0)))
+        Next
+        Dim c = Azienda.Sql(Ditta.Db, "select CCORRENTE, cin from contatti where IdContatto = 57").Rows(0)
+        Assert.Equal("000099 X", String.Join(" ", c.ItemArray))
+    End Sub
+End Class
