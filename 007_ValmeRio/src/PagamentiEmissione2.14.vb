@@ -36,11 +36,12 @@ Partial Friend Class PagamentiEmissione2
 
         cn.Execute(sql)
 
-        ' The header total is computed before any row is written. It uses the same batch, Emetti,
+        ' The header total is computed before any row is written. It uses the same batch, amount, Emetti,
         ' Presentata and Sepa filters as the row query below, so a change to one needs the same
         ' change in the other.
         sql = "Select   Sum(ImportoPagamento-ImportoRitenuta) FROM PagamentiDistintaDefinitiva  " ''Controlla se ci sono Pagamenti in Distinte con lo stesso numero (o altre)
         sql = sql & vbCrLf & " Where numerodistinta = " & Id_Distinta
+        sql = sql & vbCrLf & " AND   (ImportoPagamento-ImportoRitenuta) > 0 "
         sql = sql & vbCrLf & " AND   Emetti =1 "
         sql = sql & vbCrLf & " AND   Presentata =0 "
 
