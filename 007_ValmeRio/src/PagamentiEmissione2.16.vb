@@ -102,12 +102,11 @@ Partial Friend Class PagamentiEmissione2
 
 
 
-        ' The entered figure is divided by 100: entering 2500 gives 25.00. The result must be
-        ' strictly below ImportoPagamento. With a payment of 25.00, entering 2500 is rejected, the
-        ' cell is restored and nothing is written.
+        ' The entered amount is saved as it is. It must be strictly below ImportoPagamento. With a
+        ' payment of 25.00, entering 25 is rejected, the cell is restored and nothing is written.
         If CampoOrd = "ImportoRitenuta" Then
             Dim XImp As Decimal = DataGrid2.Rows(PosDgv2).Cells("ImportoPagamento").Value
-            Dim XImp1 As Decimal = DataGrid2.Rows(PosDgv2).Cells(CampoOrd).Value / 100
+            Dim XImp1 As Decimal = DataGrid2.Rows(PosDgv2).Cells(CampoOrd).Value
             If XImp < XImp1 Or XImp = XImp1 Then
                 DataGrid2.Rows(PosDgv2).Cells(CampoOrd).Value = SalvaValore
                 SalvaValore = ""
