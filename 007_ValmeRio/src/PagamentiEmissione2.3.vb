@@ -176,7 +176,6 @@ Partial Friend Class PagamentiEmissione2
         StampaDistinta(Id_Distinta)
 
 
-        ProgressBar1.Visible = True
 ' Both the error handler and a refused file name come back here, so the date updates and the print
 ' above run only once per click.
 restart1:
@@ -207,7 +206,7 @@ restart1:
 
         Dim x As String
         x = dirSelected & "\" & StringaDistinta
-
+        ProgressBar1.Visible = True
         Emissione(x)
         ProgressBar1.Visible = False
 
@@ -216,7 +215,7 @@ restart1:
         'periche abbiamo preso l'importo totale anche di quelle già emesoo
         'ora chiude quella emesa e preparata per emissione
 
-        On Error Resume Next 'cambia dal 2012
+        On Error GoTo ErroreNumerazione
 
         sql = " SELECT "
         sql = sql & vbCrLf & " *"
@@ -228,15 +227,15 @@ restart1:
         rrcdPag.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
 
-        ' If unpresented SEPA rows remain, Id_Distinta is replaced by a new number from
-        ' F_NumeroDistintaPagamento before the UPDATE is built, so its SET and WHERE both use that
-        ' new number.
+        ' If unpresented SEPA rows remain, they are moved from the issued batch to a new number
+        ' from F_NumeroDistintaPagamento.
         If rrcdPag.EOF = False Then
             rrcdPag.Close()
+            Dim DistintaPrecedente = Id_Distinta
             Id_Distinta = F_NumeroDistintaPagamento()
             sql = " UPDATE "
-            sql = sql & vbCrLf & "  PagamentiEmettiPagamenti Set NumeroDistinta= " & Id_Distinta
-            sql = sql & vbCrLf & "   WHERE  NumeroDistinta =" & Id_Distinta
+            sql = sql & vbCrLf & "  FornitoriEmettiPagamenti Set NumeroDistinta= " & Id_Distinta
+            sql = sql & vbCrLf & "   WHERE  NumeroDistinta =" & DistintaPrecedente
             sql = sql & vbCrLf & " AND   Presentata=0 "
             sql = sql & vbCrLf & " AND   Sepa  = 1 "
 
@@ -256,6 +255,9 @@ vbErrorHandler:
         ' Resume clears the error and reopens the folder dialog; cancelling that dialog leaves
         ' through the IsNt check below.
         Resume restart1
+ErroreNumerazione:
+        MsgBox(Err.Description)
+        Exit Sub
 
     End Sub
 
