@@ -32,13 +32,28 @@ Public Class SvisteIssue56fTests
         Next
         Dim f = Apri("PagamentiEmissione3")
         Dim banche = CType(Controllo(f, "DataGrid2"), DataGridView)
-        banche.CurrentCell = banche.Rows(0).Cells("CodiceSia")
+        banche.CurrentCell = banche.Rows.Cast(Of DataGridViewRow).First(Function(r) CInt(r.Cells("IDBanca").Value) = 100).Cells("CodiceSia")
         Azienda.ModaliChiuse(Sub() Azienda.Evento(banche, "OnDoubleClick", EventArgs.Empty))
         Clic(f, "Button1")
         Dim emessi = Azienda.Sql(db, "select NumeroPagamento, Note from FornitoriEmettiPagamenti order by NumeroFattura")
         Assert.Equal(2, emessi.Rows.Count)
         Assert.Equal(emessi.Rows(0)(0), emessi.Rows(1)(0))
         Assert.Equal(1, Split(CStr(emessi.Rows(1)(1)), " del ").Length - 1)
-        Assert.Equal(0, CInt(Azienda.Sql(db, "select count(*) from FornitoriPreparaPagamentiManServer").Rows(0)(0)))
+        Assert.Equal(0, CInt(Azienda.Sql(db, "select count(*) from FornitoriPreparaPagamentiManServer where IDBanca = 100").Rows(0)(0)))
+    End Sub
+
+    ''' <summary>An ABI typed in the bank grid (DataGrid2) keeps its leading zero: 03069, not 3069
+    ''' (all-digit text went through a Double and was written unquoted).</summary>
+    <Fact>
+    Public Sub LAbiDellaBancaTieneLoZero()
+        Azienda.Sql(Ditta.Db, "insert into BancheSedi (nomeconto, IDConto, IDProgetto, IDSede, IDValuta, IDStato) values (@p0, 110, 10000001, 1, 1001, 1)", "Banca Nairobi")
+        Azienda.Sql(Ditta.Db, "insert into FornitoriPreparaPagamentiManServer (IdFornitore, idprogettoRendiconto, IdSedeCompetenza, IDBanca, NumeroDistinta, MioAbi, Manuale) values (6, 10000001, 1, 110, 7, '01005', 1)")
+        Dim f = Apri("PagamentiEmissione3")
+        Dim banche = CType(Controllo(f, "DataGrid2"), DataGridView)
+        Dim riga = banche.Rows.Cast(Of DataGridViewRow).First(Function(r) CInt(r.Cells("IDBanca").Value) = 110)
+        banche.CurrentCell = riga.Cells("MioAbi")
+        riga.Cells("MioAbi").Value = "03069"
+        Azienda.ModaliChiuse(Sub() Azienda.Evento(banche, "OnCellEndEdit", New DataGridViewCellEventArgs(banche.CurrentCell.ColumnIndex, riga.Index)))
+        Assert.Equal("03069", CStr(Azienda.Sql(Ditta.Db, "select MioAbi from FornitoriPreparaPagamentiManServer where IDBanca = 110").Rows(0)(0)))
     End Sub
 End Class
