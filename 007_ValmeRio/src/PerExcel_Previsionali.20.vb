@@ -55,10 +55,12 @@ Partial Module PerExcel_Previsionali
         ' Strictly earlier years only. The year itself appears in the month columns, and later
         ' years appear in MesiFuturi.
         ssq += "               AND (ANNO < A.ANNO) "
-        ' The subquery is tied to the outer source only when rows are split by source. Otherwise
-        ' it totals every source of the project.
+        ' The subquery is tied to the outer source when rows are split by source. Otherwise it
+        ' totals sources 1 and 4, as the outer rows do.
         If SiNo = False Then
             ssq += "               AND (IdRisorsa = A.IdRisorsa)"
+        Else
+            ssq += "               AND (IdRisorsa = 1 or IdRisorsa = 4)"
         End If
         ' The same office filter as the outer query is repeated here, so the earlier and later
         ' totals cover the same office.
@@ -107,6 +109,8 @@ Partial Module PerExcel_Previsionali
         ssq += "               AND (ANNO < A.ANNO) "
         If SiNo = False Then
             ssq += "               AND (IdRisorsa = A.IdRisorsa)"
+        Else
+            ssq += "               AND (IdRisorsa = 1 or IdRisorsa = 4)"
         End If
         If Not IsNt(F_sede) Then
             ssq += "               AND idsedecompetenza = " & F_sede
@@ -153,6 +157,8 @@ Partial Module PerExcel_Previsionali
         ssq += "               AND (ANNO > A.ANNO) "
         If SiNo = False Then
             ssq += "               AND (IdRisorsa = A.IdRisorsa)"
+        Else
+            ssq += "               AND (IdRisorsa = 1 or IdRisorsa = 4)"
         End If
         If Not IsNt(F_sede) Then
             ssq += "               AND idsedecompetenza = " & F_sede
@@ -196,6 +202,8 @@ Partial Module PerExcel_Previsionali
         ssq += "               AND (ANNO > A.ANNO) "
         If SiNo = False Then
             ssq += "               AND (IdRisorsa = A.IdRisorsa)"
+        Else
+            ssq += "               AND (IdRisorsa = 1 or IdRisorsa = 4)"
         End If
         If Not IsNt(F_sede) Then
             ssq += "               AND idsedecompetenza = " & F_sede
@@ -208,21 +216,20 @@ Partial Module PerExcel_Previsionali
         ssq += "           ) "
         ssq += " END AS MesiFuturi, "
 
-        ' The month columns divide summed amounts by the average rate, unlike the per-row division
-        ' used for earlier and later years. For example, 100 at rate 2 plus 100 at rate 4 gives
-        ' 200/3 = 66.67 here, but 75 row by row.
-        ssq += " SUM(A.Mese1) / AVG(Tasso) AS Mese1, "
-        ssq += " SUM(A.Mese2) / AVG(Tasso) AS Mese2, "
-        ssq += " SUM(A.Mese3) / AVG(Tasso) AS Mese3, "
-        ssq += " SUM(A.Mese4) / AVG(Tasso) AS Mese4, "
-        ssq += " SUM(A.Mese5) / AVG(Tasso) AS Mese5, "
-        ssq += " SUM(A.Mese6) / AVG(Tasso) AS Mese6, "
-        ssq += " SUM(A.Mese7) / AVG(Tasso) AS Mese7, "
-        ssq += " SUM(A.Mese8) / AVG(Tasso) AS Mese8, "
-        ssq += " SUM(A.Mese9) / AVG(Tasso) AS Mese9, "
-        ssq += " SUM(A.Mese10) / AVG(Tasso) AS Mese10, "
-        ssq += " SUM(A.Mese11) / AVG(Tasso) AS Mese11, "
-        ssq += " SUM(A.Mese12) / AVG(Tasso) AS Mese12"
+        ' The month columns divide each row by its own rate before summing, as the earlier and
+        ' later years do. For example, 100 at rate 2 plus 100 at rate 4 gives 75.
+        ssq += " SUM(A.Mese1 / Tasso) AS Mese1, "
+        ssq += " SUM(A.Mese2 / Tasso) AS Mese2, "
+        ssq += " SUM(A.Mese3 / Tasso) AS Mese3, "
+        ssq += " SUM(A.Mese4 / Tasso) AS Mese4, "
+        ssq += " SUM(A.Mese5 / Tasso) AS Mese5, "
+        ssq += " SUM(A.Mese6 / Tasso) AS Mese6, "
+        ssq += " SUM(A.Mese7 / Tasso) AS Mese7, "
+        ssq += " SUM(A.Mese8 / Tasso) AS Mese8, "
+        ssq += " SUM(A.Mese9 / Tasso) AS Mese9, "
+        ssq += " SUM(A.Mese10 / Tasso) AS Mese10, "
+        ssq += " SUM(A.Mese11 / Tasso) AS Mese11, "
+        ssq += " SUM(A.Mese12 / Tasso) AS Mese12"
 
         ssq += " FROM         "
         ssq += "  PrevisionaleAnno AS A"
