@@ -180,9 +180,9 @@ Partial Module PerExcel_Previsionali
         GestisciExcel.MyXl.Application.Cells(8, 6).Select()
         ' Row 8 is the balance: rows 2 to 6 are added, then row 7 (project charges) is subtracted.
         ' Rows 9 and 10 sit below this range and never enter the balance.
-        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[-6]C:R[-2]C)-R[-1]C"
+        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[-6]C:R[-2]C)-R[-1]C"
         GestisciExcel.MyXl.Application.Cells(8, 7).Select()
-        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[-6]C:R[-2]C)-R[-1]C"
+        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[-6]C:R[-2]C)-R[-1]C"
         Riga = 6
 
         For i = 1 To 12
@@ -225,9 +225,9 @@ Partial Module PerExcel_Previsionali
             GestisciExcel.MyXl.Application.Cells(10, Riga + 3).Value = (FunzioniBudget.F_DebitiCrediti(DataMese, F_sede, False, False, 0))
 
             GestisciExcel.MyXl.Application.Cells(8, (Riga + 2)).Select()
-            GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[-6]C:R[-2]C)-R[-1]C"
+            GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[-6]C:R[-2]C)-R[-1]C"
             GestisciExcel.MyXl.Application.Cells(8, (Riga + 3)).Select()
-            GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[-6]C:R[-2]C)-R[-1]C"
+            GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[-6]C:R[-2]C)-R[-1]C"
             Riga = Riga + 2
         Next
 
@@ -256,9 +256,9 @@ Partial Module PerExcel_Previsionali
         GestisciExcel.MyXl.Application.Cells(4, Riga + 3).Value = 0
 
         GestisciExcel.MyXl.Application.Cells(8, (Riga + 2)).Select()
-        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[-6]C:R[-2]C)-R[-1]C"
+        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[-6]C:R[-2]C)-R[-1]C"
         GestisciExcel.MyXl.Application.Cells(8, (Riga + 3)).Select()
-        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[-6]C:R[-2]C)-R[-1]C"
+        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[-6]C:R[-2]C)-R[-1]C"
 
 
 
@@ -574,18 +574,19 @@ LeggiQ:
                 MeseInizio = Month(dAtt.Fields("DataInizio").Value)
                 MeseFine = Month(dAtt.Fields("DataFine").Value)
 
-                RigaQuidep = 7
+                RigaQuidep = 5 + 2 * MeseInizio
 
                 ' One cell is written per month from MeseInizio to MeseFine, two columns apart,
-                ' starting at column 8 (H). Both values are calendar months, so a period whose end
-                ' month comes before its start month writes no cells.
+                ' each in the forecast column of its own month (January in column 8, H). Both
+                ' values are calendar months, so a period whose end month comes before its start
+                ' month writes no cells.
                 For counterMese = MeseInizio To MeseFine
                     RigaQuidep = RigaQuidep + 1
 
                     ' A currency id above 1001 is converted by dividing by the TassoInforEuro
                     ' rate; any other id takes ValMensile unchanged.
                     If dAtt.Fields("IdValuta").Value > 1001 Then
-                        .Cells(Riga, RigaQuidep).Value = dAtt.Fields("ValMensile").Value / TassoInforEuro(dAtt.Fields("IdValuta").Value, DateSerial(Year(dAtt.Fields("DataInizio").Value), Month(dAtt.Fields("DataInizio").Value) + MeseInizio, 0)) * -1
+                        .Cells(Riga, RigaQuidep).Value = dAtt.Fields("ValMensile").Value / TassoInforEuro(dAtt.Fields("IdValuta").Value, DateSerial(Year(dAtt.Fields("DataInizio").Value), counterMese + 1, 0)) * -1
                     Else
                         ' Recoveries are written as negative values, so in the row 7 sum they
                         ' offset project spending, and row 8 then subtracts the net amount.
@@ -615,124 +616,124 @@ LeggiQ:
         GestisciExcel.MyXl.Application.Selection.FormulaR1C1 = "="
         ' From row 7, R[5] is row 12 and R[Riga - 7] is row Riga, so each total sums row 12
         ' through the last written row, projects and recoveries together. For example, with Riga =
-        ' 40 the formula is =somma(R[5]C:R[33]C), which covers rows 12 to 40.
-        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[5]C:R[" & Riga - 7 & "]C)"
+        ' 40 the formula is =SUM(R[5]C:R[33]C), which covers rows 12 to 40.
+        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[5]C:R[" & Riga - 7 & "]C)"
 
         GestisciExcel.xlSheet.Range("G7").Select()
         GestisciExcel.MyXl.Application.Selection.FormulaR1C1 = "="
-        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[5]C:R[" & Riga - 7 & "]C)"
+        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[5]C:R[" & Riga - 7 & "]C)"
 
         GestisciExcel.xlSheet.Range("H7").Select()
         GestisciExcel.MyXl.Application.Selection.FormulaR1C1 = "="
-        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[5]C:R[" & Riga - 7 & "]C)"
+        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[5]C:R[" & Riga - 7 & "]C)"
 
         GestisciExcel.xlSheet.Range("I7").Select()
         GestisciExcel.MyXl.Application.Selection.FormulaR1C1 = "="
-        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[5]C:R[" & Riga - 7 & "]C)"
+        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[5]C:R[" & Riga - 7 & "]C)"
 
         GestisciExcel.xlSheet.Range("J7").Select()
         GestisciExcel.MyXl.Application.Selection.FormulaR1C1 = "="
-        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[5]C:R[" & Riga - 7 & "]C)"
+        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[5]C:R[" & Riga - 7 & "]C)"
 
 
         GestisciExcel.xlSheet.Range("K7").Select()
         GestisciExcel.MyXl.Application.Selection.FormulaR1C1 = "="
-        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[5]C:R[" & Riga - 7 & "]C)"
+        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[5]C:R[" & Riga - 7 & "]C)"
 
         GestisciExcel.xlSheet.Range("L7").Select()
         GestisciExcel.MyXl.Application.Selection.FormulaR1C1 = "="
-        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[5]C:R[" & Riga - 7 & "]C)"
+        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[5]C:R[" & Riga - 7 & "]C)"
 
         GestisciExcel.xlSheet.Range("M7").Select()
         GestisciExcel.MyXl.Application.Selection.FormulaR1C1 = "="
-        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[5]C:R[" & Riga - 7 & "]C)"
+        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[5]C:R[" & Riga - 7 & "]C)"
 
         GestisciExcel.xlSheet.Range("N7").Select()
         GestisciExcel.MyXl.Application.Selection.FormulaR1C1 = "="
-        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[5]C:R[" & Riga - 7 & "]C)"
+        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[5]C:R[" & Riga - 7 & "]C)"
 
 
         GestisciExcel.xlSheet.Range("O7").Select()
         GestisciExcel.MyXl.Application.Selection.FormulaR1C1 = "="
-        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[5]C:R[" & Riga - 7 & "]C)"
+        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[5]C:R[" & Riga - 7 & "]C)"
 
 
         GestisciExcel.xlSheet.Range("P7").Select()
         GestisciExcel.MyXl.Application.Selection.FormulaR1C1 = "="
-        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[5]C:R[" & Riga - 7 & "]C)"
+        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[5]C:R[" & Riga - 7 & "]C)"
 
         GestisciExcel.xlSheet.Range("Q7").Select()
         GestisciExcel.MyXl.Application.Selection.FormulaR1C1 = "="
-        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[5]C:R[" & Riga - 7 & "]C)"
+        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[5]C:R[" & Riga - 7 & "]C)"
 
         GestisciExcel.xlSheet.Range("R7").Select()
         GestisciExcel.MyXl.Application.Selection.FormulaR1C1 = "="
-        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[5]C:R[" & Riga - 7 & "]C)"
+        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[5]C:R[" & Riga - 7 & "]C)"
 
         GestisciExcel.xlSheet.Range("S7").Select()
         GestisciExcel.MyXl.Application.Selection.FormulaR1C1 = "="
-        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[5]C:R[" & Riga - 7 & "]C)"
+        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[5]C:R[" & Riga - 7 & "]C)"
 
         GestisciExcel.xlSheet.Range("T7").Select()
         GestisciExcel.MyXl.Application.Selection.FormulaR1C1 = "="
-        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[5]C:R[" & Riga - 7 & "]C)"
+        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[5]C:R[" & Riga - 7 & "]C)"
 
         GestisciExcel.xlSheet.Range("U7").Select()
         GestisciExcel.MyXl.Application.Selection.FormulaR1C1 = "="
-        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[5]C:R[" & Riga - 7 & "]C)"
+        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[5]C:R[" & Riga - 7 & "]C)"
 
         GestisciExcel.xlSheet.Range("V7").Select()
         GestisciExcel.MyXl.Application.Selection.FormulaR1C1 = "="
-        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[5]C:R[" & Riga - 7 & "]C)"
+        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[5]C:R[" & Riga - 7 & "]C)"
 
 
         GestisciExcel.xlSheet.Range("W7").Select()
         GestisciExcel.MyXl.Application.Selection.FormulaR1C1 = "="
-        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[5]C:R[" & Riga - 7 & "]C)"
+        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[5]C:R[" & Riga - 7 & "]C)"
 
         GestisciExcel.xlSheet.Range("X7").Select()
         GestisciExcel.MyXl.Application.Selection.FormulaR1C1 = "="
-        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[5]C:R[" & Riga - 7 & "]C)"
+        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[5]C:R[" & Riga - 7 & "]C)"
 
         GestisciExcel.xlSheet.Range("Y7").Select()
         GestisciExcel.MyXl.Application.Selection.FormulaR1C1 = "="
-        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[5]C:R[" & Riga - 7 & "]C)"
+        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[5]C:R[" & Riga - 7 & "]C)"
 
         GestisciExcel.xlSheet.Range("Z7").Select()
         GestisciExcel.MyXl.Application.Selection.FormulaR1C1 = "="
-        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[5]C:R[" & Riga - 7 & "]C)"
+        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[5]C:R[" & Riga - 7 & "]C)"
 
 
         GestisciExcel.xlSheet.Range("AA7").Select()
         GestisciExcel.MyXl.Application.Selection.FormulaR1C1 = "="
-        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[5]C:R[" & Riga - 7 & "]C)"
+        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[5]C:R[" & Riga - 7 & "]C)"
 
 
         GestisciExcel.xlSheet.Range("AB7").Select()
         GestisciExcel.MyXl.Application.Selection.FormulaR1C1 = "="
-        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[5]C:R[" & Riga - 7 & "]C)"
+        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[5]C:R[" & Riga - 7 & "]C)"
 
         GestisciExcel.xlSheet.Range("AC7").Select()
         GestisciExcel.MyXl.Application.Selection.FormulaR1C1 = "="
-        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[5]C:R[" & Riga - 7 & "]C)"
+        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[5]C:R[" & Riga - 7 & "]C)"
 
 
         GestisciExcel.xlSheet.Range("AD7").Select()
         GestisciExcel.MyXl.Application.Selection.FormulaR1C1 = "="
-        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[5]C:R[" & Riga - 7 & "]C)"
+        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[5]C:R[" & Riga - 7 & "]C)"
 
         GestisciExcel.xlSheet.Range("AE7").Select()
         GestisciExcel.MyXl.Application.Selection.FormulaR1C1 = "="
-        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[5]C:R[" & Riga - 7 & "]C)"
+        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[5]C:R[" & Riga - 7 & "]C)"
 
 
         GestisciExcel.xlSheet.Range("AF7").Select()
         GestisciExcel.MyXl.Application.Selection.FormulaR1C1 = "="
-        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[5]C:R[" & Riga - 7 & "]C)"
+        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[5]C:R[" & Riga - 7 & "]C)"
 
         GestisciExcel.xlSheet.Range("AG7").Select()
         GestisciExcel.MyXl.Application.Selection.FormulaR1C1 = "="
-        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[5]C:R[" & Riga - 7 & "]C)"
+        GestisciExcel.MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[5]C:R[" & Riga - 7 & "]C)"
 
         ' This runs after all values are written, so it applies to the labels and totals already
         ' in rows 2 to 10.

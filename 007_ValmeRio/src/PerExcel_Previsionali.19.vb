@@ -242,9 +242,9 @@ Partial Module PerExcel_Previsionali
         MyXl.Application.Cells.Item(9, 6).Select()
         ' The result in row 9 is rows 2 to 7 added up, minus row 8. Each column of the block is
         ' closed this way, so row 9 feeds the next month's opening in row 2.
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[-7]C:R[-2]C)-R[-1]C"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[-7]C:R[-2]C)-R[-1]C"
         MyXl.Application.Cells.Item(9, 7).Select()
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[-7]C:R[-2]C)-R[-1]C"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[-7]C:R[-2]C)-R[-1]C"
 
         ' NRigaP is a column counter here. Month m goes in columns 2m+6 (planned) and 2m+7
         ' (actual). January is H/I, December is AD/AE, and after the loop NRigaP is 30, so the
@@ -293,9 +293,9 @@ Partial Module PerExcel_Previsionali
             MyXl.Application.Cells.Item(12, NRigaP + 2).Value = 0
             MyXl.Application.Cells.Item(12, NRigaP + 3).Value = F_DebitiCrediti(rS, F_sede, False, False, 0)
             MyXl.Application.Cells.Item(9, NRigaP + 2).Select()
-            MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[-7]C:R[-2]C)-R[-1]C"
+            MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[-7]C:R[-2]C)-R[-1]C"
             MyXl.Application.Cells.Item(9, NRigaP + 3).Select()
-            MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[-7]C:R[-2]C)-R[-1]C"
+            MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[-7]C:R[-2]C)-R[-1]C"
             NRigaP = NRigaP + 2
         Next
         ' The year-total opening refers to row 8, not row 9 as the months do.
@@ -320,9 +320,9 @@ Partial Module PerExcel_Previsionali
         MyXl.Application.Cells.Item(12, NRigaP + 2).Value = 0
         MyXl.Application.Cells.Item(12, NRigaP + 3).Value = F_DebitiCrediti(rS, F_sede, False, True, 0)
         MyXl.Application.Cells.Item(9, NRigaP + 2).Select()
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[-7]C:R[-2]C)-R[-1]C"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[-7]C:R[-2]C)-R[-1]C"
         MyXl.Application.Cells.Item(9, NRigaP + 3).Select()
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[-7]C:R[-2]C)-R[-1]C"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[-7]C:R[-2]C)-R[-1]C"
 
 L0:
         On Error GoTo L0
@@ -559,9 +559,9 @@ L0:
                 Stringa = DateDiff(DateInterval.Month, rsD1, rsD2) + 1
                 M1 = Month(rsD1)
                 M2 = Month(rsD2)
-                ' RigaAgg is a column index. It starts at 7 and moves by two each month, so the
-                ' amounts land in the Prev columns and skip the Cons columns.
-                RigaAgg = 7
+                ' RigaAgg is a column index. It starts two columns before M1's pair and moves by two
+                ' each month, so the amounts land in the Prev column of their own month.
+                RigaAgg = 5 + 2 * M1
                 ' If the end month has a lower number than the start month, for example November
                 ' to February of the next year, this loop does not run and the row shows only the
                 ' project name.
@@ -571,7 +571,7 @@ L0:
                     ' TassoInforEuro rate. Other amounts are taken as they are. Both are negated,
                     ' so recoveries pull down the row 8 totals.
                     If dAtt.Fields("IdValuta").Value > 1001 Then
-                        .Cells.Item(NRigaP, RigaAgg).Value = (dAtt.Fields("ValMensile").Value / TassoInforEuro(dAtt.Fields("IdValuta").Value, DateSerial(Year(rsD1), Month(rsD1) + M1, 0))) * -1
+                        .Cells.Item(NRigaP, RigaAgg).Value = (dAtt.Fields("ValMensile").Value / TassoInforEuro(dAtt.Fields("IdValuta").Value, DateSerial(Year(rsD1), QuantiSpesi + 1, 0))) * -1
                     Else
                         .Cells.Item(NRigaP, RigaAgg).Value = dAtt.Fields("ValMensile").Value * -1
                     End If
@@ -596,82 +596,82 @@ L0:
         ' Row 8 adds up from row 15, the first project row, down to row NRigaP. For example, with
         ' NRigaP = 40 the offset is R[32], which is row 40, so it takes in both the project rows
         ' and the recovery rows.
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[7]C:R[" + CStr(NRigaP - 8) + "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[7]C:R[" + CStr(NRigaP - 8) + "]C)"
         xlSheet.Range("I8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[7]C:R[" + CStr(NRigaP - 8) + "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[7]C:R[" + CStr(NRigaP - 8) + "]C)"
         xlSheet.Range("J8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[7]C:R[" + CStr(NRigaP - 8) + "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[7]C:R[" + CStr(NRigaP - 8) + "]C)"
         xlSheet.Range("K8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[7]C:R[" + CStr(NRigaP - 8) + "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[7]C:R[" + CStr(NRigaP - 8) + "]C)"
         xlSheet.Range("L8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[7]C:R[" + CStr(NRigaP - 9) + "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[7]C:R[" + CStr(NRigaP - 9) + "]C)"
         xlSheet.Range("M8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[7]C:R[" + CStr(NRigaP - 8) + "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[7]C:R[" + CStr(NRigaP - 8) + "]C)"
         xlSheet.Range("N8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[7]C:R[" + CStr(NRigaP - 8) + "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[7]C:R[" + CStr(NRigaP - 8) + "]C)"
         xlSheet.Range("O8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[7]C:R[" + CStr(NRigaP - 8) + "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[7]C:R[" + CStr(NRigaP - 8) + "]C)"
         xlSheet.Range("P8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[7]C:R[" + CStr(NRigaP - 8) + "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[7]C:R[" + CStr(NRigaP - 8) + "]C)"
         xlSheet.Range("Q8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[7]C:R[" + CStr(NRigaP - 8) + "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[7]C:R[" + CStr(NRigaP - 8) + "]C)"
         xlSheet.Range("R8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[7]C:R[" + CStr(NRigaP - 8) + "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[7]C:R[" + CStr(NRigaP - 8) + "]C)"
         xlSheet.Range("S8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[7]C:R[" + CStr(NRigaP - 8) + "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[7]C:R[" + CStr(NRigaP - 8) + "]C)"
         xlSheet.Range("T8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[7]C:R[" + CStr(NRigaP - 8) + "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[7]C:R[" + CStr(NRigaP - 8) + "]C)"
         xlSheet.Range("U8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[7]C:R[" + CStr(NRigaP - 8) + "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[7]C:R[" + CStr(NRigaP - 8) + "]C)"
         xlSheet.Range("V8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[7]C:R[" + CStr(NRigaP - 8) + "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[7]C:R[" + CStr(NRigaP - 8) + "]C)"
         xlSheet.Range("W8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[7]C:R[" + CStr(NRigaP - 8) + "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[7]C:R[" + CStr(NRigaP - 8) + "]C)"
         xlSheet.Range("X8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[7]C:R[" + CStr(NRigaP - 8) + "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[7]C:R[" + CStr(NRigaP - 8) + "]C)"
         xlSheet.Range("Y8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[7]C:R[" + CStr(NRigaP - 8) + "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[7]C:R[" + CStr(NRigaP - 8) + "]C)"
         xlSheet.Range("Z8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[7]C:R[" + CStr(NRigaP - 8) + "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[7]C:R[" + CStr(NRigaP - 8) + "]C)"
         xlSheet.Range("AA8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[7]C:R[" + CStr(NRigaP - 8) + "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[7]C:R[" + CStr(NRigaP - 8) + "]C)"
         xlSheet.Range("AB8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[7]C:R[" + CStr(NRigaP - 8) + "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[7]C:R[" + CStr(NRigaP - 8) + "]C)"
         xlSheet.Range("AC8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[7]C:R[" + CStr(NRigaP - 8) + "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[7]C:R[" + CStr(NRigaP - 8) + "]C)"
         xlSheet.Range("AD8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[7]C:R[" + CStr(NRigaP - 8) + "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[7]C:R[" + CStr(NRigaP - 8) + "]C)"
         xlSheet.Range("AE8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[7]C:R[" + CStr(NRigaP - 8) + "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[7]C:R[" + CStr(NRigaP - 8) + "]C)"
         xlSheet.Range("AF8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[7]C:R[" + CStr(NRigaP - 8) + "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[7]C:R[" + CStr(NRigaP - 8) + "]C)"
         xlSheet.Range("AG8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[7]C:R[" + CStr(NRigaP - 8) + "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[7]C:R[" + CStr(NRigaP - 8) + "]C)"
 
         MyXl.Application.Rows("2:12").Select()
         MyXl.Application.Selection.Font.Bold = True

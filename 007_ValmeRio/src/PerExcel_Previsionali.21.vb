@@ -173,9 +173,9 @@ Partial Module PerExcel_Previsionali
         MyXl.Application.Cells(9, 6).Select()
         ' Row 9 holds the balance: rows 2 to 7 of the same column added up, minus row 8. Row 8
         ' later receives the totals of all account and recovery rows.
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[-7]C:R[-2]C)-R[-1]C"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[-7]C:R[-2]C)-R[-1]C"
         MyXl.Application.Cells(9, 7).Select()
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[-7]C:R[-2]C)-R[-1]C"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[-7]C:R[-2]C)-R[-1]C"
 
 
         'stimo prima parte tabella
@@ -239,9 +239,9 @@ Partial Module PerExcel_Previsionali
             MyXl.Application.Cells(12, i + 3).Value = F_DebitiCrediti(PrimoGennaio, 0, False, False, Id_Progetto)
 
             MyXl.Application.Cells(9, i + 2).Select()
-            MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[-7]C:R[-2]C)-R[-1]C"
+            MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[-7]C:R[-2]C)-R[-1]C"
             MyXl.Application.Cells(9, i + 3).Select()
-            MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[-7]C:R[-2]C)-R[-1]C"
+            MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[-7]C:R[-2]C)-R[-1]C"
             i = i + 2
         Next
 
@@ -272,9 +272,9 @@ Partial Module PerExcel_Previsionali
         MyXl.Application.Cells(12, i + 3).Value = F_DebitiCrediti(PrimoGennaio, 0, False, True, Id_Progetto)
 
         MyXl.Application.Cells(9, i + 2).Select()
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[-7]C:R[-2]C)-R[-1]C"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[-7]C:R[-2]C)-R[-1]C"
         MyXl.Application.Cells(9, i + 3).Select()
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[-7]C:R[-2]C)-R[-1]C"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[-7]C:R[-2]C)-R[-1]C"
 prolog:
         MyXl.Application.Cells(1, 6).Value = "Previsionale loco "
         MyXl.Application.Cells(1, 6).Font.Size = 20
@@ -569,10 +569,10 @@ prolog:
                 MeseDal = Month(dAtt.Fields("DataInizio").Value)
                 MeseAl = Month(dAtt.Fields("DataFine").Value)
 
-                i = 7
+                i = 5 + 2 * MeseDal
 
                 ' One value is written per month from MeseDal to MeseAl, each on the forecast side
-                ' of a pair; i steps by 2 starting at column H.
+                ' of its own month's pair (January in column H); i steps by 2.
                 For m = MeseDal To MeseAl
 
                     i = i + 1
@@ -607,87 +607,87 @@ prolog:
         ' righe, the last one written; e.g. righe = 40 gives R[32], which is row 40. The range
         ' spans account rows, the blank separator rows and the recovery rows, and must change if
         ' the first account row moves.
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & righe - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & righe - 8 & "]C)"
 
         xlSheet.Range("I8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & righe - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & righe - 8 & "]C)"
 
         xlSheet.Range("J8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & righe - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & righe - 8 & "]C)"
         xlSheet.Range("K8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & righe - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & righe - 8 & "]C)"
         xlSheet.Range("L8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & righe - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & righe - 8 & "]C)"
         xlSheet.Range("M8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & righe - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & righe - 8 & "]C)"
         xlSheet.Range("N8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & righe - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & righe - 8 & "]C)"
         xlSheet.Range("O8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & righe - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & righe - 8 & "]C)"
         xlSheet.Range("P8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & righe - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & righe - 8 & "]C)"
         xlSheet.Range("Q8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & righe - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & righe - 8 & "]C)"
         xlSheet.Range("R8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & righe - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & righe - 8 & "]C)"
         xlSheet.Range("S8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & righe - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & righe - 8 & "]C)"
         xlSheet.Range("T8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & righe - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & righe - 8 & "]C)"
         xlSheet.Range("U8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & righe - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & righe - 8 & "]C)"
         xlSheet.Range("V8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & righe - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & righe - 8 & "]C)"
         xlSheet.Range("W8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & righe - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & righe - 8 & "]C)"
         xlSheet.Range("X8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & righe - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & righe - 8 & "]C)"
         xlSheet.Range("Y8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & righe - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & righe - 8 & "]C)"
         xlSheet.Range("Z8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & righe - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & righe - 8 & "]C)"
 
         xlSheet.Range("AA8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
 
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & righe - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & righe - 8 & "]C)"
 
         xlSheet.Range("AB8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & righe - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & righe - 8 & "]C)"
         xlSheet.Range("AC8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & righe - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & righe - 8 & "]C)"
         xlSheet.Range("AD8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & righe - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & righe - 8 & "]C)"
         xlSheet.Range("AE8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & righe - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & righe - 8 & "]C)"
         xlSheet.Range("AF8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & righe - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & righe - 8 & "]C)"
         xlSheet.Range("AG8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & righe - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & righe - 8 & "]C)"
         ' This runs after all values are written, so the bold size 9 header rows override the
         ' sheet-wide size 8.
         MyXl.Application.Rows("2:12").Select()

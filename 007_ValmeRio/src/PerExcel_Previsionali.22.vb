@@ -176,9 +176,9 @@ Partial Module PerExcel_Previsionali
 
         MyXl.Application.Cells(9, 6).Select()
         ' The closing balance is rows 2 to 7 added up, minus the overheads in row 8.
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[-7]C:R[-2]C)-R[-1]C"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[-7]C:R[-2]C)-R[-1]C"
         MyXl.Application.Cells(9, 7).Select()
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[-7]C:R[-2]C)-R[-1]C"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[-7]C:R[-2]C)-R[-1]C"
 
         ' Each month moves two columns right. Month 1 writes columns 8/9 (H/I) and month 12 writes
         ' 30/31 (AD/AE). colonna ends at 30, so the totals land in 32/33.
@@ -244,9 +244,9 @@ Partial Module PerExcel_Previsionali
             MyXl.Application.Cells(12, colonna + 3).Value = F_DebitiCrediti(DataIniziale, 0, False, False, Id_Progetto)
 
             MyXl.Application.Cells(9, colonna + 2).Select()
-            MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[-7]C:R[-2]C)-R[-1]C"
+            MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[-7]C:R[-2]C)-R[-1]C"
             MyXl.Application.Cells(9, colonna + 3).Select()
-            MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[-7]C:R[-2]C)-R[-1]C"
+            MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[-7]C:R[-2]C)-R[-1]C"
             colonna = colonna + 2
         Next Mese
 
@@ -283,9 +283,9 @@ Partial Module PerExcel_Previsionali
 
 
         MyXl.Application.Cells(9, colonna + 2).Select()
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[-7]C:R[-2]C)-R[-1]C"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[-7]C:R[-2]C)-R[-1]C"
         MyXl.Application.Cells(9, colonna + 3).Select()
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[-7]C:R[-2]C)-R[-1]C"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[-7]C:R[-2]C)-R[-1]C"
 
 L0:
         MyXl.Application.Cells(1, 6).Value = "Previsionale loco "
@@ -564,9 +564,9 @@ L0:
                 Dim MeseIni, MeseFine As Integer
                 MeseIni = Month(CDate(dAtt.Fields("DataInizio").Value))
                 MeseFine = Month(CDate(dAtt.Fields("DataFine").Value))
-                Colonna = 7
+                Colonna = 5 + 2 * MeseIni
                 ' Stepping by two keeps the values in the forecast columns of the monthly pairs,
-                ' starting at column 8 (H).
+                ' each in its own month's pair (January in column 8, H).
                 For Mese = MeseIni To MeseFine
                     Colonna = Colonna + 1
                     ' IdValuta above 1001 keeps the sign of ValMensile. Any other value is written
@@ -599,93 +599,93 @@ L0:
         ' rows 14 to 40. Row 9 then subtracts this total.
         xlSheet.Range("H8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & Riga - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & Riga - 8 & "]C)"
 
         xlSheet.Range("I8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & Riga - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & Riga - 8 & "]C)"
         xlSheet.Range("J8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & Riga - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & Riga - 8 & "]C)"
         xlSheet.Range("K8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & Riga - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & Riga - 8 & "]C)"
 
         xlSheet.Range("L8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & Riga - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & Riga - 8 & "]C)"
         xlSheet.Range("M8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & Riga - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & Riga - 8 & "]C)"
         xlSheet.Range("N8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & Riga - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & Riga - 8 & "]C)"
         xlSheet.Range("O8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & Riga - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & Riga - 8 & "]C)"
         xlSheet.Range("P8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & Riga - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & Riga - 8 & "]C)"
         xlSheet.Range("Q8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & Riga - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & Riga - 8 & "]C)"
         xlSheet.Range("R8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & Riga - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & Riga - 8 & "]C)"
         xlSheet.Range("S8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & Riga - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & Riga - 8 & "]C)"
         xlSheet.Range("T8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & Riga - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & Riga - 8 & "]C)"
         xlSheet.Range("U8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & Riga - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & Riga - 8 & "]C)"
         xlSheet.Range("V8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & Riga - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & Riga - 8 & "]C)"
         xlSheet.Range("W8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & Riga - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & Riga - 8 & "]C)"
         xlSheet.Range("X8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & Riga - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & Riga - 8 & "]C)"
         xlSheet.Range("Y8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & Riga - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & Riga - 8 & "]C)"
         xlSheet.Range("Z8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & Riga - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & Riga - 8 & "]C)"
 
 
         xlSheet.Range("AA8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & Riga - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & Riga - 8 & "]C)"
 
         xlSheet.Range("AB8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & Riga - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & Riga - 8 & "]C)"
 
         xlSheet.Range("AC8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & Riga - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & Riga - 8 & "]C)"
 
         xlSheet.Range("AD8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & Riga - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & Riga - 8 & "]C)"
 
         xlSheet.Range("AE8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & Riga - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & Riga - 8 & "]C)"
 
         xlSheet.Range("AF8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & Riga - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & Riga - 8 & "]C)"
 
         ' AG is the year-total column of the account rows. AF holds Mesifuturi there.
         xlSheet.Range("AG8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & Riga - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & Riga - 8 & "]C)"
 
         ' finisce con le macro di formattazione
         With MyXl.Application

@@ -169,10 +169,10 @@ Partial Module PerExcel_Previsionali
         MyXl.Application.Cells(9, 6).Select()
         ' Row 9 is the closing balance: rows 2 to 7 as stored minus row 8 (project charges). Rows
         ' 6 and 7 are added, so their sign comes from the values written there.
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[-7]C:R[-2]C)-R[-1]C"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[-7]C:R[-2]C)-R[-1]C"
 
         MyXl.Application.Cells(9, 7).Select()
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[-7]C:R[-2]C)-R[-1]C"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[-7]C:R[-2]C)-R[-1]C"
 
         Dim T As Integer
         Dim t1 As Integer
@@ -250,10 +250,10 @@ Partial Module PerExcel_Previsionali
             MyXl.Application.Cells(12, T + 3).Value = F_DebitiCrediti(bbB, 0, False, False, Id_Progetto)
 
             MyXl.Application.Cells(9, T + 2).Select()
-            MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[-7]C:R[-2]C)-R[-1]C"
+            MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[-7]C:R[-2]C)-R[-1]C"
 
             MyXl.Application.Cells(9, T + 3).Select()
-            MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[-7]C:R[-2]C)-R[-1]C"
+            MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[-7]C:R[-2]C)-R[-1]C"
 
             T = T + 2
 
@@ -302,11 +302,11 @@ Partial Module PerExcel_Previsionali
 
         MyXl.Application.Cells(9, T + 2).Select()
 
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[-7]C:R[-2]C)-R[-1]C"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[-7]C:R[-2]C)-R[-1]C"
 
         MyXl.Application.Cells(9, T + 3).Select()
 
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[-7]C:R[-2]C)-R[-1]C"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[-7]C:R[-2]C)-R[-1]C"
 
 L0:
         MyXl.Application.Cells(1, 6).Value = "Previsionale loco "
@@ -663,9 +663,9 @@ L0:
 
                 fine = Month(CDate(dAtt.Fields("DataFine").Value))
 
-                ' Each month from the start month to the end month takes the next planned column
-                ' from H onward, skipping the actual columns. A March–May entry fills H, J and L.
-                i = 7
+                ' Each month from the start month to the end month takes its own planned column
+                ' (January in H), skipping the actual columns. A March–May entry fills L, N and P.
+                i = 5 + 2 * mse
 
                 ' If the end month number is lower than the start month number, for example an
                 ' entry crossing into the next year, no cells are written for this row.
@@ -706,130 +706,130 @@ L0:
 
         ' Row 8 sums from row 14 down to the last row written, k, so it covers the budget lines
         ' and any overhead entries. With k = 20 this is R[6]C:R[12]C, rows 14 to 20.
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & k - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & k - 8 & "]C)"
 
         xlSheet.Range("I8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
 
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & k - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & k - 8 & "]C)"
 
         xlSheet.Range("J8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
 
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & k - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & k - 8 & "]C)"
 
         xlSheet.Range("K8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
 
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & k - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & k - 8 & "]C)"
 
         xlSheet.Range("L8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & k - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & k - 8 & "]C)"
 
         xlSheet.Range("M8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
 
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & k - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & k - 8 & "]C)"
 
         xlSheet.Range("N8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
 
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & k - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & k - 8 & "]C)"
 
         xlSheet.Range("O8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
 
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & k - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & k - 8 & "]C)"
 
         xlSheet.Range("P8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
 
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & k - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & k - 8 & "]C)"
 
         xlSheet.Range("Q8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
 
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & k - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & k - 8 & "]C)"
 
         xlSheet.Range("R8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
 
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & k - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & k - 8 & "]C)"
 
         xlSheet.Range("S8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
 
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & k - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & k - 8 & "]C)"
 
         xlSheet.Range("T8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
 
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & k - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & k - 8 & "]C)"
 
         xlSheet.Range("U8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
 
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & k - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & k - 8 & "]C)"
 
         xlSheet.Range("V8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
 
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & k - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & k - 8 & "]C)"
 
         xlSheet.Range("W8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & k - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & k - 8 & "]C)"
 
         xlSheet.Range("X8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
 
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & k - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & k - 8 & "]C)"
 
         xlSheet.Range("Y8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
 
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & k - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & k - 8 & "]C)"
 
         xlSheet.Range("Z8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
 
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & k - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & k - 8 & "]C)"
 
         xlSheet.Range("AA8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
 
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & k - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & k - 8 & "]C)"
 
         xlSheet.Range("AB8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
 
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & k - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & k - 8 & "]C)"
 
         xlSheet.Range("AC8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
 
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & k - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & k - 8 & "]C)"
 
         xlSheet.Range("AD8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
 
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & k - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & k - 8 & "]C)"
 
         xlSheet.Range("AE8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
 
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & k - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & k - 8 & "]C)"
 
         xlSheet.Range("AF8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
 
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & k - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & k - 8 & "]C)"
 
         xlSheet.Range("AG8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
 
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=somma(R[6]C:R[" & k - 8 & "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[6]C:R[" & k - 8 & "]C)"
 
         ' Header block rows 2–12 become bold 9 pt over the 8 pt body set at the start.
         MyXl.Application.Rows("2:12").Select()
