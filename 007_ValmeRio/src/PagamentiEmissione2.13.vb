@@ -153,7 +153,7 @@ Partial Friend Class PagamentiEmissione2
                         NumeroFattura = FillR(NumeroFattura, 24)
                     Else
                         ' Note is the last fallback and is cut to 24 characters.
-                        Stringa = Trim(rrcdPag.Fields("Note").Value)
+                        If IsDBNull(rrcdPag.Fields("Note").Value) Then Stringa = "" Else Stringa = Trim(rrcdPag.Fields("Note").Value)
                         Dim xlen As Integer = Len(Stringa)
                         If xlen > 24 Then
                             Stringa = Strings.Left(Stringa, 24)

@@ -176,7 +176,7 @@ Partial Friend Class PagamentiEmissione2
                             NumeroFattura = FillR(NumeroFattura, 24)
 
                         Else
-                            Stringa = Trim(rrcdPag.Fields("Note").Value)
+                            If IsDBNull(rrcdPag.Fields("Note").Value) Then Stringa = "" Else Stringa = Trim(rrcdPag.Fields("Note").Value)
                             L = Len(Stringa)
                             ' Notes longer than 24 characters are cut to 24 so the reference keeps
                             ' a fixed width.
