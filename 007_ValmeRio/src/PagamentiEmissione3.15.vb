@@ -62,7 +62,7 @@ Partial Class PagamentiEmissione3
                         sql = "update FornitoriEmettiPagamenti   set Sepa = 0"
                         sql = sql + vbCrLf + "Where IdFornitore = " & C_ContattoAnagr
                         sql = sql + vbCrLf + "And (NOT EXISTS (Select idStato From Stati where Sepa = 1 and IdStato=FornitoriEmettiPagamenti.IdStato)  "
-                        sql = sql + vbCrLf + "OR NOT IdValuta = 1001 ) "
+                        sql = sql + vbCrLf + "OR IdValuta IS NULL OR NOT IdValuta = 1001 ) "
                         cn.Execute(sql)
 
                         ' The same two-step rule applies to the final payments.
@@ -75,7 +75,7 @@ Partial Class PagamentiEmissione3
                         sql = "update PagamentiDistintaDefinitiva   set Sepa = 0"
                         sql = sql + vbCrLf + "Where IdFornitore = " & C_ContattoAnagr
                         sql = sql + vbCrLf + "And (NOT EXISTS (Select idStato From Stati where Sepa = 1 and IdStato=PagamentiDistintaDefinitiva.IdStato)  "
-                        sql = sql + vbCrLf + "OR NOT IdValuta = 1001 ) "
+                        sql = sql + vbCrLf + "OR IdValuta IS NULL OR NOT IdValuta = 1001 ) "
                         cn.Execute(sql)
                         cn.CommitTrans()
                         ' The transaction is over, so a later error goes back to the next statement.
