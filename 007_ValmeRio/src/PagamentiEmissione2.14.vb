@@ -36,11 +36,12 @@ Partial Friend Class PagamentiEmissione2
 
         cn.Execute(sql)
 
-        ' The header total is computed before any row is written. It uses the same batch, Emetti,
+        ' The header total is computed before any row is written. It uses the same batch, amount, Emetti,
         ' Presentata and Sepa filters as the row query below, so a change to one needs the same
         ' change in the other.
         sql = "Select   Sum(ImportoPagamento-ImportoRitenuta) FROM PagamentiDistintaDefinitiva  " ''Controlla se ci sono Pagamenti in Distinte con lo stesso numero (o altre)
         sql = sql & vbCrLf & " Where numerodistinta = " & Id_Distinta
+        sql = sql & vbCrLf & " AND   (ImportoPagamento-ImportoRitenuta) > 0 "
         sql = sql & vbCrLf & " AND   Emetti =1 "
         sql = sql & vbCrLf & " AND   Presentata =0 "
 
@@ -155,7 +156,7 @@ Partial Friend Class PagamentiEmissione2
 
                     If Not IsNt(rrcdPag.Fields("MaxNumFatt").Value) Then
 
-                        Stringa = Trim(rrcdPag.Fields("MaxNumFatt").Value)
+                        Stringa = Strings.Left(Trim(rrcdPag.Fields("MaxNumFatt").Value), 24)
                         L = Len(Stringa)
                         Stringa = Stringa & Space(24 - L)
                         NumeroFattura = Stringa
@@ -175,7 +176,7 @@ Partial Friend Class PagamentiEmissione2
                             NumeroFattura = FillR(NumeroFattura, 24)
 
                         Else
-                            Stringa = Trim(rrcdPag.Fields("Note").Value)
+                            If IsDBNull(rrcdPag.Fields("Note").Value) Then Stringa = "" Else Stringa = Trim(rrcdPag.Fields("Note").Value)
                             L = Len(Stringa)
                             ' Notes longer than 24 characters are cut to 24 so the reference keeps
                             ' a fixed width.
