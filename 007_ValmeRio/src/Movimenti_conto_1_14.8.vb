@@ -121,33 +121,7 @@ Partial Friend Class Movimenti_conto_1_14
 
         If Not IsNt(Text1.Text) Then
 
-            Stringa = Text1.Text
-            Stringa = Replace(Stringa, ",", "%")
-            Stringa = Replace(Stringa, "!", "%")
-            Stringa = Replace(Stringa, "\", "%")
-            Stringa = Replace(Stringa, Chr(34), "%")
-            Stringa = Replace(Stringa, "£", "%")
-            Stringa = Replace(Stringa, "$", "%")
-            Stringa = Replace(Stringa, "&", "%")
-            Stringa = Replace(Stringa, "/", "%")
-            Stringa = Replace(Stringa, "(", "%")
-            Stringa = Replace(Stringa, ")", "%")
-            Stringa = Replace(Stringa, "=", "%")
-            Stringa = Replace(Stringa, "?", "%")
-            Stringa = Replace(Stringa, "^", "%")
-            Stringa = Replace(Stringa, "'", "%")
-            Stringa = Replace(Stringa, "*", "%")
-            Stringa = Replace(Stringa, "+", "%")
-            Stringa = Replace(Stringa, "[", "%")
-            Stringa = Replace(Stringa, "]", "%")
-            Stringa = Replace(Stringa, "#", "%")
-            Stringa = Replace(Stringa, "@", "%")
-            Stringa = Replace(Stringa, "§", "%")
-            Stringa = Replace(Stringa, ".", "%")
-            Stringa = Replace(Stringa, ",", "%")
-            Stringa = Replace(Stringa, ";", "%")
-            Stringa = Replace(Stringa, ":", "%")
-            Stringa = Replace(Stringa, "-", "%")
+            Stringa = PulisciTestoRicerca(Text1.Text)
 
             sql += vbCrLf & " and (  "
             sql += vbCrLf & " p.description like  " & "'%" & Stringa & "%'"

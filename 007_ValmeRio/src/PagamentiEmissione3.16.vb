@@ -54,10 +54,8 @@ Partial Friend Class PagamentiEmissione3
             On Error GoTo CreaErr
         End If
         ' Numeric text outside the code columns goes through a Double and back with the current
-        ' culture, so "0012" is stored as "12". Code columns keep the text as typed.
-        If IsNumeric(Valore) And Not (Chiave = "CAP" Or Chiave = "ABI" Or Chiave = "Cab" _
-         Or Chiave = "CCorrente" Or Chiave = "Cin" Or Chiave = "Sportello" _
-         Or Chiave = "Codicefiscale" Or Chiave = "PartitaIva") Then
+        ' culture, so "0012" is stored as "12". Code columns (ColonnaAnagrafica) keep the text as typed.
+        If IsNumeric(Valore) And Not ColonnaAnagrafica(Chiave) Then
             ImportoValue = Valore
             Valore = ImportoValue
         End If
