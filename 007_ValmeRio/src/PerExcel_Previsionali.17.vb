@@ -168,7 +168,7 @@ Partial Module PerExcel_Previsionali
             End If
             'tasso
 
-            If Not IsNt(dAtt.Fields("Tasso").Value) And dAtt.Fields("Tasso").Value > 1 Then
+            If Not IsNt(dAtt.Fields("Tasso").Value) AndAlso dAtt.Fields("Tasso").Value > 1 Then
                 MyXl.Application.Cells(x, 14).Value = dAtt.Fields("Tasso").Value
             Else
 
