@@ -162,7 +162,7 @@ Partial Module PerExcel_Previsionali
                 ' A stored rate is used only when it is above 1. Otherwise the start year's rate
                 ' is looked up, and if that lookup gives exactly 1, TassoInforEuro for the start
                 ' date is used instead.
-                If Not IsNt(dAtt!Tasso) And dAtt!Tasso > 1 Then
+                If Not IsNt(dAtt!Tasso) AndAlso dAtt!Tasso > 1 Then
                     .Cells(Riga, 14).Value = dAtt!Tasso
                 Else
 
