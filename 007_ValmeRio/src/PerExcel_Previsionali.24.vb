@@ -188,7 +188,7 @@ L0:     sql = "delete  FROM PartitaDoppiaBudgetValuta" & NomePc & " "
                     GoTo LZ3
                 End If
                 If rrcd1!numerotransazione = NTMex And rrcd1!idsede = idsedemex Then
-                    GoTo LZ3
+                    GoTo LZ4
                 End If
                 If Not IsNt(NTMex) And Not IsNt(idsedemex) Then
                     TblInput = "select "
@@ -213,11 +213,11 @@ L0:     sql = "delete  FROM PartitaDoppiaBudgetValuta" & NomePc & " "
                     Else
                         rrcd23.Close()
                         TblInput = "select idtransazione, "
-                        ' The difference is taken from DareRendiconto and AvereRendiconto but
-                        ' booked into the Euro columns of a single row. A negative value means
+                        ' The difference is taken from DareRendiconto and AvereRendiconto and
+                        ' booked into the same columns of a single row. A negative value means
                         ' credits exceed debits, so its absolute value is added to the row with
-                        ' the smallest positive eurodepositi. Example: dare 100.00 and avere
-                        ' 100.03 give -0.03, and that row's eurodepositi grows by 0.03.
+                        ' the smallest positive DareRendiconto. Example: dare 100.00 and avere
+                        ' 100.03 give -0.03, and that row's DareRendiconto grows by 0.03.
                         If PrelieviC < 0 Then
                             TblInput = TblInput & " *"
 
@@ -227,12 +227,12 @@ L0:     sql = "delete  FROM PartitaDoppiaBudgetValuta" & NomePc & " "
                             TblInput = TblInput & " NumeroTransazione = " & NTMex
                             TblInput = TblInput & " and idsede = " & idsedemex
 
-                            TblInput = TblInput & " and eurodepositi > 0"
-                            TblInput = TblInput & " order by eurodepositi "
+                            TblInput = TblInput & " and DareRendiconto > 0"
+                            TblInput = TblInput & " order by DareRendiconto "
                             rrcd23.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                             If rrcd23.EOF = False Then
                                 rrcd23.MoveFirst()
-                                rrcd23("eurodepositi").Value += (PrelieviC * -1)
+                                rrcd23("DareRendiconto").Value += (PrelieviC * -1)
                                 Cn_rrcd1Update(rrcd23)
 
                             End If
@@ -240,7 +240,7 @@ L0:     sql = "delete  FROM PartitaDoppiaBudgetValuta" & NomePc & " "
                         Else
 
                             ' A zero or positive difference is added to the row with the smallest
-                            ' positive europrelievi. Example: dare 50.02 and avere 50.00 add 0.02
+                            ' positive AvereRendiconto. Example: dare 50.02 and avere 50.00 add 0.02
                             ' there. A zero difference writes the value back unchanged.
                             TblInput = TblInput & " *"
 
@@ -249,12 +249,12 @@ L0:     sql = "delete  FROM PartitaDoppiaBudgetValuta" & NomePc & " "
                             TblInput = TblInput & " NumeroTransazione = " & NTMex
                             TblInput = TblInput & " and idsede = " & idsedemex
 
-                            TblInput = TblInput & " and europrelievi > 0"
-                            TblInput = TblInput & " order by europrelievi "
+                            TblInput = TblInput & " and AvereRendiconto > 0"
+                            TblInput = TblInput & " order by AvereRendiconto "
                             rrcd23.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                             If rrcd23.EOF = False Then
                                 rrcd23.MoveFirst()
-                                rrcd23("europrelievi").Value += (PrelieviC)
+                                rrcd23("AvereRendiconto").Value += (PrelieviC)
                                 Cn_rrcd1Update(rrcd23)
                             End If
 
@@ -266,6 +266,7 @@ L0:     sql = "delete  FROM PartitaDoppiaBudgetValuta" & NomePc & " "
 
                 End If
 
+LZ4:
                 ValutaMex1 = rrcd1!IdValuta
 
                 If rrcd1.Fields!IdValuta.Value = ValutaIncassi Then
@@ -297,7 +298,7 @@ L0:     sql = "delete  FROM PartitaDoppiaBudgetValuta" & NomePc & " "
                         rrcd0.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                         ' With no rate, or a null one, cambio2 is 1 and amounts are copied as they
                         ' are.
-                        If Not rrcd0.EOF And Not IsNt(rrcd0!Tasso) Then
+                        If Not rrcd0.EOF AndAlso Not IsNt(rrcd0!Tasso) Then
                             cambio2 = rrcd0!Tasso
                         Else
                             cambio2 = 1
@@ -323,7 +324,7 @@ L0:     sql = "delete  FROM PartitaDoppiaBudgetValuta" & NomePc & " "
                         End If
                         TblInput = TblInput & " order by inizio desc"
                         rrcd0.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-                        If Not rrcd0.EOF And Not IsNt(rrcd0!Tasso) Then
+                        If Not rrcd0.EOF AndAlso Not IsNt(rrcd0!Tasso) Then
                             cambio2 = 1 / rrcd0!Tasso
                         Else
                             cambio2 = 1
@@ -389,7 +390,7 @@ L0:     sql = "delete  FROM PartitaDoppiaBudgetValuta" & NomePc & " "
                             ' Each row is rounded to 2 decimals on its own, with
                             ' round-half-to-even by default. Because of this, a transaction's
                             ' converted debits and credits can differ by a few cents, and that
-                            ' difference is absorbed when the next transaction starts.
+                            ' difference is absorbed when the transaction is balanced.
                             rrcd1!AvereRendiconto = Math.Round(Prelievi / cambio2, 2)
                             rrcd1!Darerendiconto = Math.Round(Depositi / cambio2, 2)
                             ' TassoCambio holds the inverse of cambio2 in both branches.
@@ -417,6 +418,8 @@ LZ3:
                 rrcd1.MoveNext()
             Loop
             rrcd1.Close()
+            ' The last transaction has no following one to trigger its balancing.
+            If Not IsNt(NTMex) And Not IsNt(idsedemex) Then BilanciaRendiconto(NTMex, idsedemex)
 
             rrcd10.MoveNext()
         Loop
@@ -448,6 +451,26 @@ L2:     Close_rrcd()
 L4:
         MsgBox(Err.Description)
         Resume Next
+    End Sub
+
+    Private Sub BilanciaRendiconto(ByVal NT As Integer, ByVal idsede As Integer)
+        Dim Differenza As Decimal
+        Dim Colonna As String
+        Dim Filtro As String = " from PartitaDoppiaBudgetValuta" & NomePc & " where NumeroTransazione = " & NT & " and idsede = " & idsede
+        rrcd23.Open("select sum(DareRendiconto) as dare, sum(AvereRendiconto) as avere" & Filtro, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+        If Not rrcd23.EOF Then
+            Differenza = rrcd23!dare - rrcd23!avere
+        End If
+        rrcd23.Close()
+        ' A negative difference goes to DareRendiconto, otherwise to AvereRendiconto.
+        If Differenza < 0 Then Colonna = "DareRendiconto" Else Colonna = "AvereRendiconto"
+        rrcd23.Open("select *" & Filtro & " and " & Colonna & " > 0 order by " & Colonna, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+        If rrcd23.EOF = False Then
+            rrcd23.MoveFirst()
+            rrcd23(Colonna).Value += Math.Abs(Differenza)
+            Cn_rrcd1Update(rrcd23)
+        End If
+        rrcd23.Close()
     End Sub
 
 
