@@ -54,18 +54,18 @@ Partial Module PerExcel_Previsionali
 
         condizione = " SELECT     "
         If IsNothing.IsNt(periodo) Then
-            ss = ss & "SUM(Mese1"
-            ss = ss & " + Mese2"
-            ss = ss & " + Mese3"
-            ss = ss & " + Mese4"
-            ss = ss & " + Mese5"
-            ss = ss & " + Mese6"
-            ss = ss & " + Mese7"
-            ss = ss & " + Mese8"
-            ss = ss & " + Mese9"
-            ss = ss & " + Mese1"
-            ss = ss & " + Mese11"
-            ss = ss & " + Mese12) /tasso"
+            condizione = condizione & "SUM((Mese1"
+            condizione = condizione & " + Mese2"
+            condizione = condizione & " + Mese3"
+            condizione = condizione & " + Mese4"
+            condizione = condizione & " + Mese5"
+            condizione = condizione & " + Mese6"
+            condizione = condizione & " + Mese7"
+            condizione = condizione & " + Mese8"
+            condizione = condizione & " + Mese9"
+            condizione = condizione & " + Mese10"
+            condizione = condizione & " + Mese11"
+            condizione = condizione & " + Mese12) /tasso)"
         Else
             ' periodo must be 1 to 12. Any other value adds no column to the select list.
             Select Case periodo
@@ -198,7 +198,7 @@ Fine:
         End With
 
         ' rs was closed above, so the same Recordset can be opened again for this query.
-        condizione = " SELECT     "
+        condizione = " SELECT  IdValuta,   "
         Select Case periodo
             Case 1
                 condizione = condizione & " SUM(P.mese1 )"
@@ -234,22 +234,25 @@ Fine:
         ' The second pass takes every row of the account in any currency other than C_Valuta, so
         ' the two passes together count each forecast row once.
         condizione = condizione & "               AND not (IdValuta =  " & C_Valuta & ") "
+        condizione = condizione & "           GROUP BY IdValuta "
         With rs
             .Open(condizione, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
-            If Not .EOF Then
+            Do While Not .EOF
                 If Not IsNothing.IsNt(.Fields("Forecast").Value) Then
                     P = .Fields("Forecast").Value
-                    C = C_Valuta
-                    ' The rate is looked up for C_Valuta on the first day of the forecast month,
-                    ' and that month comes from periodo, which is why periodo is required here. C
-                    ' is a String, so C_Valuta is passed in its text form.
-                    P2 = F_TassoInforEuroDiffCambi(C, DateSerial(Anno, periodo, 1))
-                    ' Rounding is applied once to the whole foreign-currency total, not row by
-                    ' row. Example: 500 summed in other currencies at a rate of 1.1 adds 550.00 to
+                    C = CStr(.Fields("IdValuta").Value)
+                    ' The total is taken to euro at the rate of the row's currency and on to C_Valuta
+                    ' at C_Valuta's rate, both on the first day of the forecast month, and that month
+                    ' comes from periodo, which is why periodo is required here. C is a String, so
+                    ' the currency id is passed in its text form.
+                    P2 = F_TassoInforEuroDiffCambi(CStr(C_Valuta), DateSerial(Anno, periodo, 1)) / F_TassoInforEuroDiffCambi(C, DateSerial(Anno, periodo, 1))
+                    ' Rounding is applied once to each currency's total, not row by
+                    ' row. Example: 500 summed in euro with C_Valuta at a rate of 1.1 adds 550.00 to
                     ' the forecast.
                     Forecast = Forecast + Math.Round(P * P2, 2)
                 End If
-            End If
+                .MoveNext()
+            Loop
             .Close()
         End With
         F_ForecastConto = Forecast
