@@ -9,6 +9,7 @@ Partial Module PerExcel_Previsionali
     ''' The office filter comes from Id_sede and the year from AnnoPrev.
     ''' </summary>
     Public Sub ExpStaff(ByRef C_Sede As Double, ByRef C_Progetto As Double, ByRef AnnoPrev As Integer, ByRef C_tipo As Double)
+        On Error GoTo err_Esporta
         ' Cells and Range calls through MyXl.Application act on the active sheet, so each
         ' FocusSheet call must come before the writes meant for that sheet.
         FocusSheet("Expat")
