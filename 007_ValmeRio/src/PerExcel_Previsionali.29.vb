@@ -275,10 +275,10 @@ Partial Module PerExcel_Previsionali
         MyXl.Application.Cells(Rig, Col).Value = Stringa
 
 
-        ' Even columns 10 to 30 that are still empty take the value of the project month to their
+        ' Even columns 10 to 32 that are still empty take the value of the project month to their
         ' right. This runs after the formulas are written, so the total in column 34 includes the
         ' copied values once Excel recalculates.
-        For q = 10 To 31
+        For q = 10 To 32
             If IsNt(MyXl.Application.Cells(Rig, q).Value) Then
                 MyXl.Application.Cells(Rig, q).Value = MyXl.Application.Cells(Rig, q + 1).Value
             End If
