@@ -223,9 +223,9 @@ Partial Module PerExcel_Previsionali
             MyXl.Application.cells(Riga, i).Select()
             MyXl.Application.Selection.Interior.ColorIndex = 37
 
-            ' Data pairs fill columns 10 to 33, two columns per date, while the header dates sit
-            ' in columns 7, 9, up to 29.
-            i = 10
+            ' Data pairs fill columns 7 to 30, two columns per date, each pair under the header
+            ' date in columns 7, 9, up to 29.
+            i = 7
             ' Row dates follow DataInizio, while header dates follow AnnoPrev. If DataInizio is
             ' not a month end, only the first pair uses it as given; a start of 15 March is
             ' followed by 30 April.
