@@ -4,9 +4,9 @@ Partial Module PerExcel_Previsionali
 
 
     Public Sub EsportaAggPrevProgettoSoloSpesoLoco()
-        ' Until the loop sets its own handler, errors are skipped silently. A failing setup step
-        ' or query does not stop the routine here.
-        On Error Resume Next
+        ' Until the loop sets its own handler, a failing setup step or query shows its error
+        ' and ends the routine.
+        On Error GoTo nosetup
         Dim s As Integer
         Dim IdSedeCompetenza As Double
         Dim Colonna As String
@@ -854,6 +854,8 @@ Partial Module PerExcel_Previsionali
 noconto:
         MsgBox(Err.Description)
         Resume Next
+nosetup:
+        MsgBox(Err.Description)
     End Sub
 
 End Module
