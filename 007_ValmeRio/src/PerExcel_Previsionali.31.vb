@@ -601,9 +601,9 @@ Partial Module PerExcel_Previsionali
                         MyXl.Application.Cells(Rig, Col).Select()
                         Col = Col + 1
                         ' The cell holds the inverse of the average rate on 1 January. The
-                        ' currency id is passed as it stands, while the valued and closing rows
-                        ' pass it through F_ValutaIso.
-                        MyXl.Application.Cells(Rig, Col).Value = 1 / F_TassoMedioRendiconto(rrcd0.Fields("IdValuta").Value, CDate("01/01/" & AnnoPrev), Id_Progetto)
+                        ' currency id is passed through F_ValutaIso, as in the valued and closing
+                        ' rows.
+                        MyXl.Application.Cells(Rig, Col).Value = 1 / F_TassoMedioRendiconto(F_ValutaIso(rrcd0.Fields("IdValuta").Value), CDate("01/01/" & AnnoPrev), Id_Progetto)
                         Col = Col + 1
                         ' With no forecast, each planned cell repeats the spent figure written
                         ' beside it. Planned and spent totals of these rows are therefore equal.
@@ -1188,16 +1188,6 @@ Partial Module PerExcel_Previsionali
                     MyXl.Application.Cells(Rig, Col).Font.Bold = True
                     MyXl.Application.Cells(Rig, Col).Select()
                     With MyXl.Application.Selection.Interior
-                        .ColorIndex = 37
-                    End With
-                    Col = Col + 1
-                    x = x + 1
-                    MyXl.Application.Cells(Rig, Col).Value = F_SpesoMensileCashValuta(IdConto, DateSerial(AnnoPrev, x, 1), False, False, False, IdValuta, IdSedeA, True)
-                    Col = Col + 1
-                    MyXl.Application.Cells(Rig, Col).Value = 0
-                    MyXl.Application.Cells(Rig, Col).Font.Bold = True
-                    MyXl.Application.Cells(Rig, Col).Select()
-                    With MyXl.Application.Selection.Interior
                         .ColorIndex = 36
                     End With
                     Col = Col + 1
@@ -1262,13 +1252,9 @@ Partial Module PerExcel_Previsionali
                 Col = Col + 1
                 MyXl.Application.Cells(Rig, 36).Value = Stringa
                 Col = Col + 1
-                MyXl.Application.Cells(Rig, Col).Value = CaricaValore("tipocontributo", "TipoContributo", "IdTipoContributo", 1)
                 Col = Col + 1
-                ' If the account wrote no rows, s still differs from IdConto here. This account's
-                ' approved budget then goes into column 38 of that earlier row.
-                If IsNt(s) Or s <> IdConto Then
-                    MyXl.Application.Cells(Rig, Col).Value = rrcd1.Fields("BudgetApproved").Value
-                End If
+                ' Columns 37 and 38 keep what the account's own rows wrote, so nothing is
+                ' written into an earlier row.
                 s = IdConto
                 ' This is reached for every account whatever the branch, after its forecast,
                 ' ledger and closing rows.
