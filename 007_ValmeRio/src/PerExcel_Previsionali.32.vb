@@ -209,11 +209,14 @@ Excel_error:
                 xlBook = Nothing
                 MyXl = Nothing
                 Exit Sub
-            ' This and any other error number fall out of the Select into CONTINUE1, so the import
-            ' goes on.
+            ' This error number resumes at CONTINUE1, so the import goes on. Any other error
+            ' is shown and ends the import.
             Case 361
                 ' deve entrare nel file
-
+                Resume CONTINUE1
+            Case Else
+                MsgBox(Err.Description)
+                Exit Sub
         End Select
 
 CONTINUE1:
@@ -373,9 +376,10 @@ CONTINUE1:
 
 
                 Cn_rcd1Update(rrcd1)
+                Righe_saltate = 0
             End If
-            ' Righe_saltate is never reset by a good row. The import therefore stops after 51
-            ' skipped rows in total, not 51 consecutive ones.
+            ' Righe_saltate is reset by each good row. The import therefore stops after 51
+            ' consecutive skipped rows.
             If Righe_saltate > 50 Then Exit For
         Next
         On Error Resume Next
@@ -388,6 +392,7 @@ Errore_Elaborazione:
 
 
 Chiudi_pezzo:
+        If rrcd1 IsNot Nothing AndAlso rrcd1.State = Adodb.ObjectStateEnum.adStateOpen Then rrcd1.Close()
         MyXl.Application.Visible = False
         CloseExcel()
 
