@@ -36,13 +36,21 @@ L0:
 
                 On Error Resume Next
                 MsgBox("File locked ???")
+                verofalso = False
+                CloseExcel()
                 xlBook = Nothing
                 MyXl = Nothing
                 Exit Sub
 
-            ' Error 361, and any code not listed, falls through to L1, so the import continues.
+            ' Error 361 falls through to L1, so the import continues. Any code not listed ends it.
             Case 361
 
+            Case Else
+                MsgBox(Err.Description)
+                On Error Resume Next
+                verofalso = False
+                CloseExcel()
+                Exit Sub
         End Select
 L1:
         ' The DROP fails when the table does not exist yet, and that failure is ignored here.
@@ -102,8 +110,8 @@ L1:
         For j = 4 To 5000
 
             If IsNt(MyXl.Application.Cells(j, 1).Value) = True Then
-                ' The counter is never reset on a filled row. It therefore counts every blank
-                ' column-A row, not consecutive ones, and the 51st blank ends the scan.
+                ' The counter is reset on every filled row. It therefore counts consecutive blank
+                ' column-A rows, and the 51st blank in a row ends the scan.
                 Righe_saltate = Righe_saltate + 1
                 If Righe_saltate > 50 Then
                     Exit For
@@ -111,6 +119,7 @@ L1:
 
                 End If
             Else
+                Righe_saltate = 0
 
 
                 On Error GoTo L3
