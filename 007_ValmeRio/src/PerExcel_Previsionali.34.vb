@@ -105,14 +105,21 @@ L0:
                     On Error Resume Next
 
                     xlBook = MyXl.Workbooks.Open(txtFile)
+                    On Error GoTo L0
                     Resume
 
                 End If
 
                 On Error Resume Next
                 MsgBox("File locked ???")
+                CloseExcel()
                 xlBook = Nothing 'torno a liberare l'excell 
                 MyXl = Nothing 'torno a liberare l'excell 
+                Exit Sub
+            Case Else
+                MsgBox(Err.Description)
+                On Error Resume Next
+                CloseExcel()
                 Exit Sub
         End Select
 L1:
@@ -261,6 +268,7 @@ L1:
         rrcd1.Close()
 
 L2:
+        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd1.Close()
         MyXl.Application.Visible = False
         CloseExcel()
         On Error Resume Next
