@@ -36,12 +36,18 @@ L0:
                 End If
                 On Error Resume Next
                 MsgBox("File locked ???")
+                CloseExcel()
                 xlBook = Nothing
                 MyXl = Nothing
                 Exit Sub
             ' Error 361 is ignored and the import goes ahead.
             Case 361
                 GoTo L1
+            Case Else
+                MsgBox(Err.Description)
+                On Error Resume Next
+                CloseExcel()
+                Exit Sub
         End Select
 L1:
 
@@ -238,20 +244,20 @@ L1:
             ' part 0 give 400.
             If IsNt(rrcd1.Fields("importo").Value) = True Then
                 rrcd1.Fields("importo").Value = 0
-                rrcd1.Fields("importo").Value = rrcd1.Fields("importo").Value + rrcd1.Fields("Precedente").Value
-                rrcd1.Fields("importo").Value = rrcd1.Fields("importo").Value + rrcd1.Fields("mese1").Value
-                rrcd1.Fields("importo").Value = rrcd1.Fields("importo").Value + rrcd1.Fields("mese2").Value
-                rrcd1.Fields("importo").Value = rrcd1.Fields("importo").Value + rrcd1.Fields("mese3").Value
-                rrcd1.Fields("importo").Value = rrcd1.Fields("importo").Value + rrcd1.Fields("mese4").Value
-                rrcd1.Fields("importo").Value = rrcd1.Fields("importo").Value + rrcd1.Fields("Mese5").Value
-                rrcd1.Fields("importo").Value = rrcd1.Fields("importo").Value + rrcd1.Fields("Mese6").Value
-                rrcd1.Fields("importo").Value = rrcd1.Fields("importo").Value + rrcd1.Fields("Mese7").Value
-                rrcd1.Fields("importo").Value = rrcd1.Fields("importo").Value + rrcd1.Fields("Mese8").Value
-                rrcd1.Fields("importo").Value = rrcd1.Fields("importo").Value + rrcd1.Fields("Mese9").Value
-                rrcd1.Fields("importo").Value = rrcd1.Fields("importo").Value + rrcd1.Fields("Mese10").Value
-                rrcd1.Fields("importo").Value = rrcd1.Fields("importo").Value + rrcd1.Fields("Mese11").Value
-                rrcd1.Fields("importo").Value = rrcd1.Fields("importo").Value + rrcd1.Fields("Mese12").Value
-                rrcd1.Fields("importo").Value = rrcd1.Fields("importo").Value + rrcd1.Fields("Successivo").Value
+                rrcd1.Fields("importo").Value = rrcd1.Fields("importo").Value + Nz(rrcd1.Fields("Precedente").Value, 0)
+                rrcd1.Fields("importo").Value = rrcd1.Fields("importo").Value + Nz(rrcd1.Fields("mese1").Value, 0)
+                rrcd1.Fields("importo").Value = rrcd1.Fields("importo").Value + Nz(rrcd1.Fields("mese2").Value, 0)
+                rrcd1.Fields("importo").Value = rrcd1.Fields("importo").Value + Nz(rrcd1.Fields("mese3").Value, 0)
+                rrcd1.Fields("importo").Value = rrcd1.Fields("importo").Value + Nz(rrcd1.Fields("mese4").Value, 0)
+                rrcd1.Fields("importo").Value = rrcd1.Fields("importo").Value + Nz(rrcd1.Fields("Mese5").Value, 0)
+                rrcd1.Fields("importo").Value = rrcd1.Fields("importo").Value + Nz(rrcd1.Fields("Mese6").Value, 0)
+                rrcd1.Fields("importo").Value = rrcd1.Fields("importo").Value + Nz(rrcd1.Fields("Mese7").Value, 0)
+                rrcd1.Fields("importo").Value = rrcd1.Fields("importo").Value + Nz(rrcd1.Fields("Mese8").Value, 0)
+                rrcd1.Fields("importo").Value = rrcd1.Fields("importo").Value + Nz(rrcd1.Fields("Mese9").Value, 0)
+                rrcd1.Fields("importo").Value = rrcd1.Fields("importo").Value + Nz(rrcd1.Fields("Mese10").Value, 0)
+                rrcd1.Fields("importo").Value = rrcd1.Fields("importo").Value + Nz(rrcd1.Fields("Mese11").Value, 0)
+                rrcd1.Fields("importo").Value = rrcd1.Fields("importo").Value + Nz(rrcd1.Fields("Mese12").Value, 0)
+                rrcd1.Fields("importo").Value = rrcd1.Fields("importo").Value + Nz(rrcd1.Fields("Successivo").Value, 0)
             End If
 
             MyXl.Application.Cells(r, 1).Select()
@@ -277,8 +283,8 @@ Vai_avanti:
             With rrcd1
                 On Error GoTo L3
                 ' The title goes through Controlla_Likestringa because it sits inside a quoted
-                ' LIKE pattern. Rows are selected by title alone.
-                .Open("select * from tempTransfers" & NomePc & "  where titolobreve like'" & Controlla_Likestringa(rrcd3.Fields("titolobreve").Value) & "'", cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+                ' LIKE pattern. Rows are selected by title and year.
+                .Open("select * from tempTransfers" & NomePc & "  where titolobreve like'" & Controlla_Likestringa(rrcd3.Fields("titolobreve").Value) & "' and anno = " & rrcd3.Fields("Anno").Value, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
                 ' The project's existing rows for this year are deleted before inserting, so
                 ' importing the same sheet again replaces the rows instead of adding to them.
