@@ -113,6 +113,7 @@ Partial Module PerExcel_Previsionali
         Dim sqlCons As String
         Dim Risorsa As Double
 
+        Memory = Nothing
         Do Until rrcd1.EOF
             On Error GoTo Err_Renamed
             i = 0
@@ -121,7 +122,7 @@ Partial Module PerExcel_Previsionali
             Col = 0
             ' A heading row with BudgetItem and TipoConto is written only when BudgetItem differs
             ' from the previous row's. The account then goes on the next row. Memory is
-            ' module-level, so it keeps its value between exports.
+            ' cleared before the loop, so each export starts with a heading.
             If IsNt(Memory) Or Not Memory = rrcd1.Fields("BudgetItem").Value Then
                 Col = Col + 1
                 MyXl.Application.Cells(Rig, Col).Value = rrcd1.Fields("BudgetItem").Value
@@ -161,10 +162,11 @@ Partial Module PerExcel_Previsionali
             sqlCons = sqlCons & " and"
             sqlCons = sqlCons & " idconto=" & Idconto
             On Error GoTo Err_Renamed
-            ' Every forecast row for this account and AnnoPrev is written onto the same sheet row
-            ' as the account.
+            ' The first forecast row for this account and AnnoPrev is written onto the same sheet
+            ' row as the account, and each further one onto the next sheet row.
             rrcd0.Open(sqlCons, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
+            If rrcd0.State = ObjectStateEnum.adStateOpen Then
             Do Until rrcd0.EOF
                 Dim SedeC As Double
                 SedeC = rrcd0.Fields("IdSedeCompetenza").Value
@@ -244,10 +246,16 @@ Partial Module PerExcel_Previsionali
                 MyXl.Application.Cells(Rig, Col).Value = CaricaValore("tipocontributo", "TipoContributo", "IdTipoContributo", Risorsa) '22
 
                 rrcd0.MoveNext()
+                If Not rrcd0.EOF Then
+                    Rig = Rig + 1
+                    MyXl.Application.Cells(Rig, 1).Value = rrcd1.Fields("ContoReport").Value
+                    MyXl.Application.Cells(Rig, 2).Value = rrcd1.Fields("nomeconto").Value
+                End If
 
             Loop
             On Error GoTo Err_Renamed
             rrcd0.Close()
+            End If
             rrcd1.MoveNext()
         Loop
         Rig = Rig + 1
