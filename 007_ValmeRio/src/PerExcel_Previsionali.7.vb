@@ -42,7 +42,7 @@ Partial Module PerExcel_Previsionali
             End Select
             sql = sql + vbCrLf + " (IDsede = " & C_Sede & ")"
         End If
-        sql = sql + vbCrLf + " AND (IdTipoContributo=1)"
+        If InStr(1, sql, "where") > 0 Then sql = sql + vbCrLf + " AND (IdTipoContributo=1)" Else sql = sql + vbCrLf + " where (IdTipoContributo=1)"
 
         sql = sql + vbCrLf + " and (anno= " & AnnoPrev & ")"
         ' An aggregate with no grouping returns one row. When no records match, the sums come back
