@@ -51,6 +51,7 @@ Partial Module PerExcel_Previsionali
 
         rrcd2.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset,
                    ADODB.LockTypeEnum.adLockPessimistic)
+        On Error GoTo errExpInviiPrev
 
         MyXl.Application.Cells(Rig, Col).Select()
         MyXl.Application.Cells(Rig, Col).Value = 0 'Reset
@@ -105,29 +106,53 @@ Partial Module PerExcel_Previsionali
                 DataI = DateSerial(AnnoPrev, 1, 1) 'la variabile data I rappresenta la data iniziale del mese
                 ' Every other currency is converted at the rate for the first day of each month.
                 ' For example, 1000 planned in January at a rate of 1.1 adds 1100 to mese1.
-                mese1 = mese1 + rrcd2.Fields.Item("mese1").Value * F_TassoRendiconto(F_ValutaIso(ValCalcolo), DataI, C_Progetto)
+                If Not IsNt(rrcd2.Fields.Item("mese1").Value) Then
+                    mese1 = mese1 + rrcd2.Fields.Item("mese1").Value * F_TassoRendiconto(F_ValutaIso(ValCalcolo), DataI, C_Progetto)
+                End If
                 DataI = DateSerial(AnnoPrev, 2, 1) 'la variabile data I rappresenta la data iniziale del mese
-                mese2 = mese2 + rrcd2.Fields.Item("mese2").Value * F_TassoRendiconto(F_ValutaIso(ValCalcolo), DataI, C_Progetto)
+                If Not IsNt(rrcd2.Fields.Item("mese2").Value) Then
+                    mese2 = mese2 + rrcd2.Fields.Item("mese2").Value * F_TassoRendiconto(F_ValutaIso(ValCalcolo), DataI, C_Progetto)
+                End If
                 DataI = DateSerial(AnnoPrev, 3, 1) 'la variabile data I rappresenta la data iniziale del mese
-                mese3 = mese3 + rrcd2.Fields.Item("mese3").Value * F_TassoRendiconto(F_ValutaIso(ValCalcolo), DataI, C_Progetto)
+                If Not IsNt(rrcd2.Fields.Item("mese3").Value) Then
+                    mese3 = mese3 + rrcd2.Fields.Item("mese3").Value * F_TassoRendiconto(F_ValutaIso(ValCalcolo), DataI, C_Progetto)
+                End If
                 DataI = DateSerial(AnnoPrev, 4, 1) 'la variabile data I rappresenta la data iniziale del mese
-                mese4 = mese4 + rrcd2.Fields.Item("mese4").Value * F_TassoRendiconto(F_ValutaIso(ValCalcolo), DataI, C_Progetto)
+                If Not IsNt(rrcd2.Fields.Item("mese4").Value) Then
+                    mese4 = mese4 + rrcd2.Fields.Item("mese4").Value * F_TassoRendiconto(F_ValutaIso(ValCalcolo), DataI, C_Progetto)
+                End If
                 DataI = DateSerial(AnnoPrev, 5, 1) 'la variabile data I rappresenta la data iniziale del mese
-                Mese5 = Mese5 + rrcd2.Fields.Item("Mese5").Value * F_TassoRendiconto(F_ValutaIso(ValCalcolo), DataI, C_Progetto)
+                If Not IsNt(rrcd2.Fields.Item("Mese5").Value) Then
+                    Mese5 = Mese5 + rrcd2.Fields.Item("Mese5").Value * F_TassoRendiconto(F_ValutaIso(ValCalcolo), DataI, C_Progetto)
+                End If
                 DataI = DateSerial(AnnoPrev, 6, 1) 'la variabile data I rappresenta la data iniziale del mese
-                Mese6 = Mese6 + rrcd2.Fields.Item("Mese6").Value * F_TassoRendiconto(F_ValutaIso(ValCalcolo), DataI, C_Progetto)
+                If Not IsNt(rrcd2.Fields.Item("Mese6").Value) Then
+                    Mese6 = Mese6 + rrcd2.Fields.Item("Mese6").Value * F_TassoRendiconto(F_ValutaIso(ValCalcolo), DataI, C_Progetto)
+                End If
                 DataI = DateSerial(AnnoPrev, 7, 1) 'la variabile data I rappresenta la data iniziale del mese
-                Mese7 = Mese7 + rrcd2.Fields.Item("Mese7").Value * F_TassoRendiconto(F_ValutaIso(ValCalcolo), DataI, C_Progetto)
+                If Not IsNt(rrcd2.Fields.Item("Mese7").Value) Then
+                    Mese7 = Mese7 + rrcd2.Fields.Item("Mese7").Value * F_TassoRendiconto(F_ValutaIso(ValCalcolo), DataI, C_Progetto)
+                End If
                 DataI = DateSerial(AnnoPrev, 8, 1) 'la variabile data I rappresenta la data iniziale del mese
-                Mese8 = Mese8 + rrcd2.Fields.Item("Mese8").Value * F_TassoRendiconto(F_ValutaIso(ValCalcolo), DataI, C_Progetto)
+                If Not IsNt(rrcd2.Fields.Item("Mese8").Value) Then
+                    Mese8 = Mese8 + rrcd2.Fields.Item("Mese8").Value * F_TassoRendiconto(F_ValutaIso(ValCalcolo), DataI, C_Progetto)
+                End If
                 DataI = DateSerial(AnnoPrev, 9, 1) 'la variabile data I rappresenta la data iniziale del mese
-                Mese9 = Mese9 + rrcd2.Fields.Item("Mese9").Value * F_TassoRendiconto(F_ValutaIso(ValCalcolo), DataI, C_Progetto)
+                If Not IsNt(rrcd2.Fields.Item("Mese9").Value) Then
+                    Mese9 = Mese9 + rrcd2.Fields.Item("Mese9").Value * F_TassoRendiconto(F_ValutaIso(ValCalcolo), DataI, C_Progetto)
+                End If
                 DataI = DateSerial(AnnoPrev, 10, 1) 'la variabile data I rappresenta la data iniziale del mese
-                Mese10 = Mese10 + rrcd2.Fields.Item("Mese10").Value * F_TassoRendiconto(F_ValutaIso(ValCalcolo), DataI, C_Progetto)
+                If Not IsNt(rrcd2.Fields.Item("Mese10").Value) Then
+                    Mese10 = Mese10 + rrcd2.Fields.Item("Mese10").Value * F_TassoRendiconto(F_ValutaIso(ValCalcolo), DataI, C_Progetto)
+                End If
                 DataI = DateSerial(AnnoPrev, 11, 1) 'la variabile data I rappresenta la data iniziale del mese
-                Mese11 = Mese11 + rrcd2.Fields.Item("Mese11").Value * F_TassoRendiconto(F_ValutaIso(ValCalcolo), DataI, C_Progetto)
+                If Not IsNt(rrcd2.Fields.Item("Mese11").Value) Then
+                    Mese11 = Mese11 + rrcd2.Fields.Item("Mese11").Value * F_TassoRendiconto(F_ValutaIso(ValCalcolo), DataI, C_Progetto)
+                End If
                 DataI = DateSerial(AnnoPrev, 12, 1) 'la variabile data I rappresenta la data iniziale del mese
-                Mese12 = Mese12 + rrcd2.Fields.Item("Mese12").Value * F_TassoRendiconto(F_ValutaIso(ValCalcolo), DataI, C_Progetto)
+                If Not IsNt(rrcd2.Fields.Item("Mese12").Value) Then
+                    Mese12 = Mese12 + rrcd2.Fields.Item("Mese12").Value * F_TassoRendiconto(F_ValutaIso(ValCalcolo), DataI, C_Progetto)
+                End If
 
 
             End If
