@@ -51,7 +51,7 @@ Partial Module PerExcel_Previsionali
         MyXl.Application.Cells(Rig, Col).Select()
         MyXl.Application.Cells(Rig, Col).Value = 0
         MyXl.Application.Cells(Rig + 1, Col).Value = 0
-        If rrcd2.EOF = False Then
+        Do While rrcd2.EOF = False
             If IsNt(rrcd2.Fields("mese1").Value) = False Then
                 mese1 = mese1 + rrcd2.Fields("mese1").Value
             End If
@@ -88,7 +88,8 @@ Partial Module PerExcel_Previsionali
             If IsNt(rrcd2.Fields("Mese12").Value) = False Then
                 Mese12 = Mese12 + rrcd2.Fields("Mese12").Value
             End If
-        End If
+            rrcd2.MoveNext()
+        Loop
         rrcd2.Close()
         ' Planned sent figures start at column 9 and step 5 per month, matching the columns the
         ' actual figures use below.
