@@ -192,7 +192,7 @@ L4:
         End If
         Sql = Sql & vbCrLf & "  and year(Datatransazione) ="
         If AnnoPrev = 0 Then
-            Sql = Sql & Year(Today) - 1
+            Sql = Sql & Year(Today)
         Else
             Sql = Sql & AnnoPrev
         End If
