@@ -400,17 +400,16 @@ due1:
             MyXl.Application.Cells(Rig, Col).Value() = rrcd1("Città").Value
             Col = Col + 1
             MyXl.Application.Cells(Rig, Col).Value() = rrcd1("DataStart").Value
-            ' Clamping still uses AnnoPrev, not the year that was queried. A 2023 row exported for
-            ' AnnoPrev 2024 with start 01/03/2023 shows 01/01/2024, and its end of 31/12/2023
-            ' stays as it is.
-            If CDate(rrcd1("DataStart").Value) < CDate("01/01/" & AnnoPrev) Then
-                MyXl.Application.Cells(Rig, Col).Value() = "01/01/" & AnnoPrev
+            ' Clamping uses the year that was queried, AnnoPrev - 1. A 2023 row exported for
+            ' AnnoPrev 2024 with start 01/03/2022 shows 01/01/2023.
+            If CDate(rrcd1("DataStart").Value) < CDate("01/01/" & (AnnoPrev - 1)) Then
+                MyXl.Application.Cells(Rig, Col).Value() = "01/01/" & (AnnoPrev - 1)
             End If
             Col = Col + 1
 
             MyXl.Application.Cells(Rig, Col).Value() = rrcd1("DataFine").Value
-            If CDate(rrcd1("DataFine").Value) > CDate("31/12/" & AnnoPrev) Then
-                MyXl.Application.Cells(Rig, Col).Value() = "31/12/" & AnnoPrev
+            If CDate(rrcd1("DataFine").Value) > CDate("31/12/" & (AnnoPrev - 1)) Then
+                MyXl.Application.Cells(Rig, Col).Value() = "31/12/" & (AnnoPrev - 1)
             End If
             Col = Col + 1
 
@@ -545,10 +544,7 @@ tre2:
         On Error GoTo errori
         rrcd1.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
-        ' Writing starts again at row 7 of the same sheet. Cells written here replace the staff
-        ' values in the same rows and columns, and columns this loop skips keep whatever the staff
-        ' loop put there.
-        Rig = 6
+        ' Writing continues on the row after the last staff row of the same sheet.
         rrD = 0
 
         Do While Not rrcd1.EOF
