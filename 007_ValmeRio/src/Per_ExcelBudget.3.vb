@@ -33,6 +33,7 @@ Partial Module Per_ExcelBudget
 
 		Do Until rrcd30.EOF = True
 			rrcd30.MoveNext()
+			If rrcd30.EOF = True Then Exit Sub
 
 			' Starts two characters past the last stored level, so dots already counted are not
 			' counted again. With 5 stored, the scan starts at 7.
@@ -41,8 +42,8 @@ Partial Module Per_ExcelBudget
 					ContaLivelli = ContaLivelli + 1
 					If ContaLivelli > 3 Then GoTo Fine
 					LivelloN = LivelloN + 1
-					' Here the stored value is the dot's own position, not the position before it.
-					arrayLivelli(LivelloN) = iii
+					' Here too the stored value is the length of the code before this dot.
+					arrayLivelli(LivelloN) = iii - 1
 				End If
 			Next iii
 			If rrcd30.EOF = True Then Exit Sub
@@ -64,6 +65,7 @@ Errore:
 
 		tblinput1 = "Select * from progetti where id = " & CStr(Id_Progetto)
 		rrcd0.Open(tblinput1, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+		Try
 
 		rrcd0.MoveFirst()
 		numero = rrcd0("Number").Value
@@ -105,7 +107,9 @@ Errore:
 
 		If IsNt(N_revisione) = False Then MyXl.Application.Cells(6, 4).Value = "Revision of Budget Nr. " & CStr(N_revisione)
 
+		Finally
 		rrcd0.Close()
+		End Try
 		MyXl.Application.Cells(6, 2).Font.Bold = True
 		MyXl.Application.Cells(6, 2).Value = "Currency : " & CaricaValore("valute", "descrizione", "id", Id_Valuta)
 	End Sub
