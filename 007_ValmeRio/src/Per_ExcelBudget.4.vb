@@ -99,6 +99,7 @@ Module Per_ExcelBudget
         Else
 
             Col += 1  ' imposto la Data del Benchmark di destra
+            MyXl.Application.Cells(z, Col).Value = Stringa
             MyXl.Application.Cells(z, Col).Font.Bold = True
 
             Col += 1  ' imposto la Data Revisione di destra
