@@ -35,7 +35,8 @@ Partial Module Per_ExcelBudget
         End With
 
         ' From here on, any runtime error skips to the next statement through L0, so a failed step
-        ' leaves a partly built sheet instead of stopping.
+        ' leaves a partly built sheet instead of stopping; if the recordset is not open, the error
+        ' is shown and the export stops.
         On Error GoTo L0
         With rrcd30
             .let_ActiveConnection(cn)
@@ -512,6 +513,7 @@ Partial Module Per_ExcelBudget
         End With
         Exit Sub
 L0:
+        If rrcd30.State = ADODB.ObjectStateEnum.adStateClosed Then MsgBox(Err.Description) : Exit Sub
         Resume Next
     End Sub
 
