@@ -29,20 +29,19 @@ Partial Module Per_ExcelBudget
 
         Dim ValutaIso As String
         Dim Cambio As Double
-        Dim CambioArrotondato As Integer
+        Dim CambioArrotondato As Long
         ' Only currencies with id above 1001 that appear on a forecast row are refreshed.
         rrcd1.Open("select id from valute where id > 1001 and exists (select idValuta from previsionaleanno where idValuta=valute.id)", cn, 3, 2)
         While Not rrcd1.EOF
             ValutaIso = F_ValutaIso(rrcd1!Id)
             Cambio = F_CambioMedioInforEuro(AnnoPrev, ValutaIso)
-            ' The rate is scaled to millionths and truncated, so 1.2345678 becomes 1234567. A rate
-            ' above 2147.483647 does not fit an Integer; the error is shown and the loop continues
-            ' with the previous value.
+            ' The rate is scaled to millionths and truncated, so 1.2345678 becomes 1234567. The
+            ' scaled value is held in a Long.
             CambioArrotondato = Int(Cambio * 1000000)
 
 
-            ' A truncated value of exactly 1 makes the loop retry with the prior year's average.
-            If CambioArrotondato = 1 Then
+            ' A default rate of 1 or 0 makes the loop retry with the prior year's average.
+            If CambioArrotondato = 1000000 Or CambioArrotondato = 0 Then
                 'provo a prendere l'anno precedente
                 CambioArrotondato = Int(F_CambioMedioInforEuro(AnnoPrev - 1, ValutaIso) * 1000000)
             End If
@@ -96,8 +95,9 @@ Partial Module Per_ExcelBudget
         Exit Sub
 errore:
         MsgBox(Err.Description)
-        ' After showing the error, execution resumes at the next statement.
-        Resume Next
+        ' After showing the error, the recordset is closed and the routine stops.
+        If rrcd1 IsNot Nothing AndAlso rrcd1.State <> 0 Then rrcd1.Close()
+        rrcd1 = New ADODB.Recordset
     End Sub
 
     Public arrayLivelli(3) As Integer
