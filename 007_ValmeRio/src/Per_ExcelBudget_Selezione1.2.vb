@@ -177,7 +177,7 @@ Partial Module Per_ExcelBudget_Selezione1
 
             Select Case N_Interim
                 ' Interim 1 runs from the project start through DateArray(0). Here the columns are
-                ' Conta<id>, SpesoValuta1001 and SpesoInterim<id>. From interim 2 on they are
+                ' Conta<id>, SpesoValuta<id> and SpesoInterim<id>. From interim 2 on they are
                 ' Conta<id>, SpesoInterim<id> and SpesoInterimEur<id>, so readers of the result
                 ' must expect the set that matches N_Interim.
                 Case Is < 2
@@ -308,7 +308,7 @@ Partial Module Per_ExcelBudget_Selezione1
                     MQ1 = MQ1 & vbNewLine & " )))  " ' fine NOT EXIST
                     MQ1 = MQ1 & vbNewLine & " )"
 
-                    MQ1 = MQ1 & vbNewLine & " END As SpesoValuta1001,"
+                    MQ1 = MQ1 & vbNewLine & " END As SpesoValuta" & ArrValuta(j) & ","
                     '*** Spesoprima senza date sbagliate
                     MQ1 = MQ1 & vbNewLine & " CASE WHEN "
                     MQ1 = MQ1 & vbNewLine & "("
