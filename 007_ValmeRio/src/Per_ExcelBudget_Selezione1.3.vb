@@ -275,10 +275,10 @@ Partial Module Per_ExcelBudget_Selezione1
                     SQL = SQL & vbCrLf & " b.idconto = " & Id_contoApertura()
                     SQL = SQL & vbCrLf & " )))  "
                     SQL = SQL & vbCrLf & " )"
-                    ' This alias is fixed and carries no currency suffix, unlike Conta and
+                    ' This alias carries the currency id as a suffix, like Conta and
                     ' SpesoInterim. In this branch it is the deposit minus withdrawal sum for the
                     ' currency, taken from project start to DateArray(0).
-                    SQL = SQL & vbCrLf & " END As SpesoValuta1001,"
+                    SQL = SQL & vbCrLf & " END As SpesoValuta" & ArrValuta(K) & ","
 
                     '<<<<<<<<<<<<<<<<<<<<<
                     ' Spesometto in E periodo precedente
@@ -559,7 +559,7 @@ Partial Module Per_ExcelBudget_Selezione1
                     SQL = SQL & vbCrLf & " )"
                     SQL = SQL & vbCrLf & " END "
                     ' The Dare/Avere sum for the current interim only, under its own alias. This
-                    ' branch has no equivalent of SpesoValuta1001.
+                    ' branch has no equivalent of SpesoValuta<id>.
                     SQL = SQL & vbCrLf & " as SpesoInterimEur" & ArrValuta(K) & ","
 
             End Select
