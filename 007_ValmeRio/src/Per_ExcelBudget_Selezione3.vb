@@ -421,10 +421,10 @@ Module Per_ExcelBudget_Selezione3
                     MyXl.Application.Cells(z, Col).Interior.ColorIndex = 34
                     Col = Col + 1
                     '..................................................................
-                    If Not IsNt(rrcd30.Fields(ColBudget).Value) Then   'Se il valore del budget non è nullo allora valorizza
+                    If Not IsNt(rrcd30.Fields(N).Value) Then   'Se il valore del budget non è nullo allora valorizza
                         ' The divisor is always field 5, the first approved budget: 500 against
-                        ' 2000 gives 25. The value is written only when the field at ColBudget is
-                        ' not IsNt, whichever interim field N is.
+                        ' 2000 gives 25. The value is written only when interim field N is not
+                        ' IsNt.
                         MyXl.Application.Cells(z, Col).Value = (rrcd30.Fields(N).Value * 100) / rrcd30.Fields(5).Value
                     End If
                 Next N
@@ -1005,8 +1005,8 @@ L0:
     Private Sub Intestazione_C(ByRef N_revisione As Integer, _
                                ByRef N_Interim As Integer, _
                                ByRef DateArray() As Date)
-        ' A level-C heading is written like the B heading, but its fill spans columns 1 to
-        ' whatever Col the last write left. When conti has no match, column 3 stays empty.
+        ' A level-C heading is written like the B heading, and its fill spans the same
+        ' N_Interim*3+8 columns. When conti has no match, column 3 stays empty.
         z = z + 1       'sale di una riga per l'intestazione
         memoria_c = Mid(rrcd30!ContoReport.Value, 1, arrayLivelli(3))
         TblInput2 = " select idchiave, NomeConto from conti"                   'legge le intestazioni dei Budget Item
@@ -1018,7 +1018,7 @@ L0:
                    ActiveConnection:=cn, _
                    CursorType:=ADODB.CursorTypeEnum.adOpenKeyset, _
                    LockType:=ADODB.LockTypeEnum.adLockBatchOptimistic)
-        For N = 1 To CShort(Col)
+        For N = 1 To CShort(N_Interim) * 3 + 8
             MyXl.Application.Cells(z, N).Select()
             MyXl.Application.Cells(z, N).Font.Bold = True           'Carattere grassetto
             With MyXl.Application.Selection.Font                          'Stampa carattere usato
