@@ -48,6 +48,7 @@ Partial Module Per_ExcelBudget_Selezione4
         MyXl.Application.Cells(z, Col).Font.Bold = True
         Col = Col + 1
 
+        MyXl.Application.Cells(z, Col).Value = Stringa
         MyXl.Application.Cells(z, Col).Font.Bold = True
         Col = Col + 1
 
