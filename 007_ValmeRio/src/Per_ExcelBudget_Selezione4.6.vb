@@ -794,9 +794,11 @@ Partial Module Per_ExcelBudget_Selezione4
         With MyXl.Application.Selection.Borders(XlBordersIndex.xlInsideHorizontal)
         End With
         Exit Sub
-' Any runtime error after the handler is set continues with the statement after the one that
-' failed. The report is still produced, with that step left out.
+' Any runtime error after the handler is set is reported, and the report stops at the step
+' that failed.
 lblerrori:
-        Resume Next
+        MsgBox(Err.Description)
+        If rrcd0.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd0.Close()
+        If rrcd30.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd30.Close()
     End Sub
 End Module
