@@ -399,6 +399,9 @@ Module Per_ExcelBudget_Selezione5
                 ApriDbSede.Stringa = "=R[-1]C+RC[-1]"
                 GestisciExcel.MyXl.Application.Cells(RigaDB, TB1).Value = ApriDbSede.Stringa
 
+                TB1 = TB1 + 1
+                GestisciExcel.MyXl.Application.Cells(RigaDB, TB1).Value = .Fields("TassoCambio").Value
+
                 If LCase(NomeContabilità) = "partitadoppiaextra" Then
                     ' The extra ledger takes three more columns from the originating partitadoppia
                     ' transaction found through idorigine. If that transaction is not found, the
