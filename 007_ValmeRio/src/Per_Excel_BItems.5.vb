@@ -87,7 +87,7 @@ Partial Module Per_Excel_BItems
 
                             ' A sub-account total is written only when rows were output since its
                             ' start.
-                            If RigaInizioSConto < Riga Then
+                            If RigaInizioSConto <= Riga Then
                                 Riga = Riga + 1
                                 For i = 1 To 16
                                     MyXl.Application.Cells(Riga, i).Select()
@@ -288,7 +288,7 @@ Partial Module Per_Excel_BItems
                 MyXl.Application.Cells(Riga, i).Font.Bold = True
             Next i
 
-            MyXl.Application.Cells(Riga, 5).Value = "Totale  " & memoria_Mastro
+            MyXl.Application.Cells(Riga, 2).Value = "Totale  " & memoria_Mastro
             'ciclo per totali Mastro
             Stringa1 = "=E" & ArrayRigheTotaliMastri(1)
             Stringa2 = "=F" & ArrayRigheTotaliMastri(1)
