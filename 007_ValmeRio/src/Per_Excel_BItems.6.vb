@@ -95,7 +95,7 @@ Partial Module Per_Excel_BItems
 
                         If memoria_SConto <> .Fields("nomesocietà").Value Or IsNothing.IsNt(memoria_SConto) = True Then
 
-                            If RigaInizioSConto < Riga Then
+                            If RigaInizioSConto <= Riga Then
 
                                 Riga = Riga + 1
                                 For i = 1 To 16
@@ -134,7 +134,8 @@ Partial Module Per_Excel_BItems
 
                         End If
                     Else
-                        RigaInizioSConto = 10
+                        RigaInizioSConto = Riga + 1
+                        memoria_SConto = .Fields("nomesocietà").Value
                     End If
 
                 End If
@@ -299,6 +300,20 @@ Partial Module Per_Excel_BItems
 
         Loop
 
+        ' The last company's subtotal is written here, because the loop writes one only when the
+        ' next company starts.
+        If VariabiliComuni.RaggruppaProgetto = True Or VariabiliComuni.RaggruppaSede = True Or VariabiliComuni.RaggruppaValuta = True Then
+            If IsNothing.IsNt(RigaInizioSConto) = False And RigaInizioSConto <= Riga Then
+                Riga = Riga + 1
+                For i = 1 To 16
+                    MyXl.Application.Cells(Riga, i).Select()
+                    MyXl.Application.Cells(Riga, i).Font.Bold = True
+                Next
+                Stringa4 = "=sum(J" & RigaInizioSConto & ":J" & Riga - 1 & ")"
+                MyXl.Application.Cells(Riga, 3).Value = "Totale " & memoria_SConto
+                MyXl.Application.Cells(Riga, 10).Value = Stringa4
+            End If
+        End If
 
         Riga = Riga + 1
         ' After the loop the record set is past the end, so it steps back to the last record to
@@ -357,7 +372,7 @@ Partial Module Per_Excel_BItems
             Next
             'SUBTOTALE MASTRO
 
-            MyXl.Application.Cells(Riga, 5).Value = "Totale  " & memoria_Mastro
+            MyXl.Application.Cells(Riga, 2).Value = "Totale  " & memoria_Mastro
             'faccio il totale
 
             Stringa1 = "=E" & ArrayRigheTotaliConti(1)
