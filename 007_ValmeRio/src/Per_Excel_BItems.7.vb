@@ -60,7 +60,7 @@ Partial Module Per_Excel_BItems
                     memoria_SConto = rrcd1.Fields("dettagli").Value
                     MemoriaValuta = rrcd1.Fields("IdValuta").Value
                     ' A currency change also resets project and site, so their checks do not add
-                    ' headings for this record. A project change leaves the site memory alone.
+                    ' headings for this record. A project change resets the site too.
                     MemoriaProgetto = rrcd1.Fields("idprogettorendiconto").Value
                     MemoriaSede = rrcd1.Fields("IdSedeCompetenza").Value
                 End If
@@ -73,6 +73,7 @@ Partial Module Per_Excel_BItems
                     memoria_SConto = rrcd1.Fields("dettagli").Value
                     MemoriaValuta = rrcd1.Fields("IdValuta").Value
                     MemoriaProgetto = rrcd1.Fields("idprogettorendiconto").Value
+                    MemoriaSede = rrcd1.Fields("IdSedeCompetenza").Value
                 End If
             End If
 
@@ -144,7 +145,7 @@ Partial Module Per_Excel_BItems
                 MyXl.Application.Cells(Riga, Colonna).Value = rrcd1.Fields(N).Value
             Next
 
-            For N = 23 To rrcd1.Fields.Count - 1
+            For N = 24 To rrcd1.Fields.Count - 1
                 Colonna = Colonna + 1
                 MyXl.Application.Cells(Riga, Colonna).Value = rrcd1.Fields(N).Value
             Next
