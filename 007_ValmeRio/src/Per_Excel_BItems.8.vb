@@ -80,6 +80,7 @@ Partial Module Per_Excel_BItems
 
                         MemoriaValuta = rrcd1.Fields("IdValuta").Value
                         MemoriaProgetto = rrcd1.Fields("idprogettorendiconto").Value
+                        MemoriaSede = rrcd1.Fields("IdSedeCompetenza").Value
                     End If
                 End If
 
