@@ -69,6 +69,7 @@ Partial Module Per_Excel_BItems
                         memoria_SConto = rrcd1.Fields("dettagli").Value
                         MemoriaValuta = rrcd1.Fields("IdValuta").Value
                         MemoriaProgetto = rrcd1.Fields("idprogetto").Value
+                        MemoriaSede = rrcd1.Fields("IdSedeCompetenza").Value
                     End If
                 End If
 
