@@ -42,7 +42,7 @@ Partial Module Per_Excel_BItems
             Next i
 
             ' The total row sits two rows below the last detail row, leaving one blank row.
-            MyXl.Application.Cells(Riga, 5).Value = "Totale  " & memoria_Mastro
+            MyXl.Application.Cells(Riga, 2).Value = "Totale  " & memoria_Mastro
             ' The formulas add up the cells in the rows listed in ArrayRigheTotaliMastri(1) to
             ' (z1). For example, rows 12, 30 and 45 give "=E12+E30+E45".
             Stringa1 = "=E" & CStr(ArrayRigheTotaliMastri(1))
