@@ -119,7 +119,7 @@ Partial Module Per_Excel_Conti
 
                             'scrive subtotale precedente
 
-                            If RigaInizioSConto < Riga Then
+                            If RigaInizioSConto <= Riga Then
 
                                 Riga = Riga + 1
                                 For i = 1 To 16
@@ -171,8 +171,8 @@ Partial Module Per_Excel_Conti
 
                     Else
 
-                        ' Otherwise the company range is set to begin at row 10.
-                        RigaInizioSConto = 10
+                        ' Otherwise the company range begins on the row after the current one.
+                        RigaInizioSConto = Riga + 1
                         memoria_SConto = rrcd1.Fields("nomesocietà").Value
                     End If
 
@@ -219,14 +219,14 @@ Partial Module Per_Excel_Conti
                         End If
 
 
-                        ' Each formula sums a block of columns from the account's first row to the
+                        ' Each formula sums from the account's first row to the
                         ' row above the subtotal. With RigaInizioConto 4 and the subtotal on row
-                        ' 12, Stringa1 is "=sum(J4:L11)".
-                        Stringa1 = "=sum(J" & RigaInizioConto & ":L" & Riga - 1 & ")"
-                        Stringa2 = "=sum(K" & RigaInizioConto & ":M" & Riga - 1 & ")"
+                        ' 12, Stringa1 is "=sum(L4:L11)".
+                        Stringa1 = "=sum(L" & RigaInizioConto & ":L" & Riga - 1 & ")"
+                        Stringa2 = "=sum(M" & RigaInizioConto & ":M" & Riga - 1 & ")"
 
-                        Stringa3 = "=sum(M" & RigaInizioConto & ":O" & Riga - 1 & ")"
-                        Stringa4 = "=sum(N" & RigaInizioConto & ":P" & Riga - 1 & ")"
+                        Stringa3 = "=sum(O" & RigaInizioConto & ":O" & Riga - 1 & ")"
+                        Stringa4 = "=sum(P" & RigaInizioConto & ":P" & Riga - 1 & ")"
 
                         MyXl.Application.Cells(Riga, 12).Value = Stringa1
                         MyXl.Application.Cells(Riga, 13).Value = Stringa2
@@ -467,9 +467,9 @@ Partial Module Per_Excel_Conti
                 End If
 
 
-                ' Column 18 is written on every row after the optional RaggruppaProgetto and
-                ' RaggruppaSede columns, so it ends up holding sedeamministrativa.
-                Colonna = 18
+                ' The column after the optional RaggruppaProgetto and RaggruppaSede columns is
+                ' written on every row and holds sedeamministrativa.
+                Colonna = Colonna + 1
                 MyXl.Application.Cells(Riga, Colonna).Select()
                 MyXl.Application.Cells(Riga, Colonna).Font.Bold = True
 
@@ -520,10 +520,10 @@ Partial Module Per_Excel_Conti
             ' This is the closing subtotal for the last account. With RigaInizioConto 4 and Riga
             ' 12, Stringa1 is "=sum(L4:L11)".
             Stringa1 = "=sum(L" & RigaInizioConto & ":L" & Riga - 1 & ")"
-            Stringa2 = "=sum(K" & RigaInizioConto & ":M" & Riga - 1 & ")"
+            Stringa2 = "=sum(M" & RigaInizioConto & ":M" & Riga - 1 & ")"
 
-            Stringa3 = "=sum(M" & RigaInizioConto & ":O" & Riga - 1 & ")"
-            Stringa4 = "=sum(N" & RigaInizioConto & ":P" & Riga - 1 & ")"
+            Stringa3 = "=sum(O" & RigaInizioConto & ":O" & Riga - 1 & ")"
+            Stringa4 = "=sum(P" & RigaInizioConto & ":P" & Riga - 1 & ")"
 
             MyXl.Application.Cells(Riga, 12).Value = Stringa1
             MyXl.Application.Cells(Riga, 13).Value = Stringa2
