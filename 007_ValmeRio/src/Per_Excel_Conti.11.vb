@@ -206,7 +206,7 @@ Partial Module Per_Excel_Conti
                                 GestisciExcel.MyXl.Application.Cells(Riga, Colonna).Select()
                                 GestisciExcel.MyXl.Application.Cells(Riga, Colonna).Font.Bold = True
 
-                                GestisciExcel.MyXl.Application.Cells(Riga, Colonna).Value = rrcd1.Fields(N).Value
+                                GestisciExcel.MyXl.Application.Cells(Riga, Colonna).Value = rrcd1.Fields(15).Value
                                 GestisciExcel.MyXl.Application.Cells(Riga, Colonna).Value = "=J" & Riga - 1 & " + H" & Riga & "-I" & Riga
 
                                 'ACTUAL
