@@ -52,6 +52,9 @@ Partial Module Per_Excel_Conti
         ' still written. rs4 is reopened and closed once for each entry that has counterpart
         ' accounts.
         Dim rs4 As New ADODB.Recordset
+        Dim RigaMovimento As Long = 0
+        Dim RigaUltima As Long = 0
+        Dim RigaSaldo As Long = 0
         While Not rrcd1.EOF
             With rrcd1
 
@@ -61,6 +64,7 @@ Partial Module Per_Excel_Conti
                     If MemoriaValutaDes <> rrcd1.Fields("descrizione").Value Or IsNothing.IsNt(MemoriaValutaDes) Then
                         Intestazione_BI_Dettagli()
                         memoria_SConto = rrcd1.Fields("dettagli").Value
+                        RigaInizioSConto = Riga
                         MemoriaValutaDes = rrcd1.Fields("descrizione").Value
                         MemoriaProgetto = rrcd1.Fields("idprogetto").Value
                         MemoriaSede = rrcd1.Fields("IdSedeCompetenza").Value
@@ -71,6 +75,7 @@ Partial Module Per_Excel_Conti
                     If MemoriaProgetto <> rrcd1.Fields("idprogetto").Value Or IsNothing.IsNt(MemoriaProgetto) Then
                         Intestazione_BI_Dettagli()
                         memoria_SConto = rrcd1.Fields("dettagli").Value
+                        RigaInizioSConto = Riga
                         MemoriaValutaDes = rrcd1.Fields("descrizione").Value
                         MemoriaProgetto = rrcd1.Fields("idprogetto").Value
                     End If
@@ -80,6 +85,7 @@ Partial Module Per_Excel_Conti
                     If MemoriaSede <> rrcd1.Fields("IdSedeCompetenza").Value Or IsNothing.IsNt(MemoriaSede) Then
                         Intestazione_BI_Dettagli()
                         memoria_SConto = rrcd1.Fields("dettagli").Value
+                        RigaInizioSConto = Riga
                         MemoriaSede = rrcd1.Fields("IdSedeCompetenza").Value
                     End If
                 End If
@@ -103,6 +109,10 @@ Partial Module Per_Excel_Conti
                 Riga = Riga + 1
                 Colonna = 1
 
+                RigaSaldo = Riga - 1
+                If RigaUltima = Riga - 1 Then RigaSaldo = RigaMovimento
+                RigaMovimento = Riga
+
                 MyXl.Application.Cells(Riga, Colonna).Value = rrcd1.Fields("BudgetItem").Value
 
                 ' Fields 7 to 14 go to columns B to I, so debit is field 13 in H and credit is
@@ -119,9 +129,9 @@ Partial Module Per_Excel_Conti
                 ' running-balance formula below.
                 MyXl.Application.Cells(Riga, Colonna).Value = rrcd1.Fields(N).Value
 
-                ' Column J is the previous row's J plus debit minus credit. For Riga 10 the
+                ' Column J is the previous entry row's J plus debit minus credit. For Riga 10 the
                 ' formula is "=J9 + H10-I10".
-                MyXl.Application.Cells(Riga, Colonna).Value = "=J" & Riga - 1 & " + H" & Riga & "-I" & Riga
+                MyXl.Application.Cells(Riga, Colonna).Value = "=J" & RigaSaldo & " + H" & Riga & "-I" & Riga
 
                 For N = 15 To 16
                     Colonna = Colonna + 1
@@ -133,7 +143,7 @@ Partial Module Per_Excel_Conti
                 MyXl.Application.Cells(Riga, Colonna).Font.Bold = True
 
                 ' Column M is the same running balance over K and L, which hold fields 15 and 16.
-                MyXl.Application.Cells(Riga, Colonna).Value = "=M" & Riga - 1 & " + K" & Riga & "-L" & Riga
+                MyXl.Application.Cells(Riga, Colonna).Value = "=M" & RigaSaldo & " + K" & Riga & "-L" & Riga
 
                 If IsNothing.IsNt(rrcd1.Fields("Spunta").Value) Then
                     Colonna = Colonna + 1
@@ -175,7 +185,7 @@ Partial Module Per_Excel_Conti
                         sql = sql & vbCrLf & " partitadoppia.idsede =" & rrcd1.Fields("idsede").Value
                         .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
-                        While Not .EOF
+                        While .State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not .EOF
 
                             ' Errors inside the counterpart loop jump to L3, which resumes at the
                             ' statement after the one that failed.
@@ -200,6 +210,7 @@ Partial Module Per_Excel_Conti
 
                 End If
 
+                RigaUltima = Riga
                 .MoveNext()
             End With
         End While
