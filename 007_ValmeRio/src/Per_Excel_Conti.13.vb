@@ -28,8 +28,8 @@ Partial Module Per_Excel_Conti
         sql = sql & vbCrLf & ",  " & NomeContabilità & ".DataFattura"
         sql = sql & vbCrLf & ",  " & NomeContabilità & ".DataReport "
         ' Char(8) pads the number with spaces to a fixed width. If the left join finds no office,
-        ' Città is NULL, and under SQL Server's default setting the whole value becomes NULL.
-        sql = sql & vbCrLf & ",  Cast(" & NomeContabilità & ".NumeroTransazione AS Char(8)) +' ' + elencosedi.Città As NumeroTransazione"
+        ' Città is taken as empty, so the number is still shown.
+        sql = sql & vbCrLf & ",  Cast(" & NomeContabilità & ".NumeroTransazione AS Char(8)) +' ' + ISNULL(elencosedi.Città, '') As NumeroTransazione"
         sql = sql & vbCrLf & ",  " & NomeContabilità & ".Description "
         sql = sql & vbCrLf & ",  " & NomeContabilità & ".Ref_Nr "
         sql = sql & vbCrLf & ",  Valute.Descrizione "
@@ -105,8 +105,9 @@ Partial Module Per_Excel_Conti
         If IsNt(ContoInizio) = False Then
             If IsNt(ContoFine) Then ContoFine = ContoInizio
             If ContoInizio > ContoFine Then
+                Dim ContoScambio = ContoInizio
                 ContoInizio = ContoFine
-                ContoFine = ApriDbSede.Stringa
+                ContoFine = ContoScambio
             End If
             sql = sql & vbCrLf & " AND "
             ' The comparison is between strings, and both ends are included. For example, '10' to
@@ -164,7 +165,7 @@ Partial Module Per_Excel_Conti
             ' Both halves of the UNION return 36 columns in the same order, and the column names
             ' come from the first SELECT. Adding, removing or moving a column in one half means
             ' doing the same in the other, using a matching literal where there is no real value.
-            sql = sql & vbCrLf & " union SELECT  "
+            sql = sql & vbCrLf & " union all SELECT  "
             sql = sql & vbCrLf & " gruppicoge.Category"
             sql = sql & vbCrLf & ",  gruppicoge.Gruppi "
             sql = sql & vbCrLf & ",  Left(gruppicoge.BudgetItem," & (Mastro_lungo() + Conto_lungo() + 1) & ")  As Number"
