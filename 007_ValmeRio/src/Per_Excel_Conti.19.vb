@@ -187,13 +187,16 @@ Partial Module Per_Excel_Conti
             ' lettura nome conto per totale
             MyXl.Application.Cells(Riga, Colonna).value = memoria_SConto
 
-            ' A failed MoveNext shows its message and resumes after the call. Silent skipping
-            ' is then restored.
+            ' A failed MoveNext shows its message and ends the loop, going on to the totals.
+            ' Silent skipping is then restored.
             On Error GoTo errori
             rsComune1.MoveNext()
             On Error Resume Next
             rsComune1 = Nothing
         End While
+
+fineRecord:
+        On Error Resume Next
 
         ' These run once after the last row, and the grand total goes on the row after
         ' wherever they leave Riga.
@@ -278,7 +281,7 @@ Partial Module Per_Excel_Conti
 
 errori:
         MsgBox(Err.Description)
-        Resume Next
+        Resume fineRecord
     End Sub
 
 
