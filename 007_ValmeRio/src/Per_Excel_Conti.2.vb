@@ -82,8 +82,8 @@ sql = sql & vbCrLf & " idValutaReport"
 ' The loop opens a new block when liv2 or liv1 differs from the previous row, so rows of one block
 ' must be adjacent; this ordering keeps them together.
 sql = sql & vbCrLf & " order by"
-sql = sql & vbCrLf & " liv2,"
 sql = sql & vbCrLf & " liv1,"
+sql = sql & vbCrLf & " liv2,"
 sql = sql & vbCrLf & " liv3,"
 sql = sql & vbCrLf & " desliv1,"
 sql = sql & vbCrLf & " desliv2,  "
@@ -140,6 +140,7 @@ L1:
                 Next
                 MyXl.Application.Cells(Riga, 1).Select()
                 MyXl.Application.Cells(Riga, 1).Value = "" & .Fields("liv1").Value & " " & .Fields("desliv1").Value
+                Riga = Riga + 1
                 ' When ImportoRigaUn gives an empty value the row is skipped. Otherwise the cursor
                 ' stays put and the same row is handled again from L1, this time by a later branch
                 ' because x is now set.
@@ -220,6 +221,10 @@ L1:
                     MyXl.Application.Cells(Riga, I).Select()
                     MyXl.Application.Cells(Riga, I).Font.Bold = True
                 Next
+                If x = .Fields("liv1").Value Then
+                    MyXl.Application.Cells(Riga, 1).Select()
+                    MyXl.Application.Cells(Riga, 1).Value = "" & .Fields("liv2").Value & " " & .Fields("desliv2").Value
+                End If
             End If
             ' A change of liv1 writes its total three rows below the last detail row and adds that
             ' row to ArrayRigheTotaliMastri for the grand total. It then clears the liv2 subtotal
