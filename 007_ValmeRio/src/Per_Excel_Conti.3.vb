@@ -185,9 +185,9 @@ Partial Module Per_Excel_Conti
                     MyXl.Application.Cells(Riga, 2).Value = .Fields("desliv1").Value
 
                     rgCapo = Riga
-                    ' rgMastro is set one past the header, so the range test above treats the
-                    ' group as holding rows even before an account is written.
-                    rgMastro = Riga + 1
+                    ' rgMastro starts on the header, so the range test above finds no rows until
+                    ' an account is written.
+                    rgMastro = Riga
 
                     memoria_Conto = .Fields("liv1").Value
 
@@ -374,7 +374,7 @@ Partial Module Per_Excel_Conti
             ArrayRigheTotaliMastri(z2) = rgMastro + 1
 
             'metto in grassetto il Mastro
-            For i = 1 To 16
+            For i = 1 To 19
                 MyXl.Application.Cells(rgMastro + 1, i).Select()
                 MyXl.Application.Cells(rgMastro + 1, i).Font.Bold = True
             Next i
@@ -505,7 +505,7 @@ Partial Module Per_Excel_Conti
             'metto in grassetto il Mastro
             Riga = rgMastro + 3
 
-            For i = 1 To 16
+            For i = 1 To 19
                 MyXl.Application.Cells(Riga, i).Select()
                 MyXl.Application.Cells(Riga, i).Font.Bold = True
             Next i
@@ -639,6 +639,7 @@ Partial Module Per_Excel_Conti
             ' the failing one.
             On Error GoTo 2
             .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+            If .State = ADODB.ObjectStateEnum.adStateClosed Then Exit Sub
 
             ' Income rows start at row 2, with the date in column O (15) and the amount in column
             ' Q (17); they share rows with the header block, which only uses column C.
