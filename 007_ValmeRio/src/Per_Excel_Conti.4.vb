@@ -69,6 +69,7 @@ Ricomincia:
                     memoria_Conto = !liv1
                     memoria_SConto = !liv2
 
+                    Riga = Riga + 1
                     MyXl.Application.Cells(Riga, 1).Select()
                     MyXl.Application.Cells(Riga, 1).Value = !liv2
                     MyXl.Application.Cells(Riga, 2).Value = !desliv2
@@ -101,7 +102,7 @@ Ricomincia:
 
                         Dim Colonna As Integer = 3
 
-                        ' Subtotals fill columns 3 to 18 of row Rg2 + 1 and sum rows Rg1 + 1 to
+                        ' Subtotals fill columns 3 to 19 of row Rg2 + 1 and sum rows Rg1 + 1 to
                         ' Rg2, the detail lines under the last header. With Rg1 = 20 and Rg2 = 24,
                         ' each formula sits in row 25 and covers rows 21 to 24.
                         Stringa = "=sum(" & Lettera(Colonna) & (Rg1 + 1) & ":" & Lettera(Colonna) & Rg2 & ")"
@@ -206,6 +207,15 @@ Ricomincia:
 
                 ElseIf (Not IsNt(memoria_SConto) And memoria_SConto <> !liv2) Or .EOF Then
 
+                    If Rg1 <> Rg2 And Rg2 = Riga Then
+                        For i = 3 To 19
+                            Stringa = "=sum(" & Lettera(i) & (Rg1 + 1) & ":" & Lettera(i) & Rg2 & ")"
+                            MyXl.Application.Cells(Rg2 + 1, i).Value = Stringa
+                        Next
+                        z2 = z2 + 1
+                        ArrayRigheTotaliMastri(z2) = Rg2 + 1
+                    End If
+
                     Riga = Riga + 2
 
 
@@ -248,7 +258,7 @@ Ricomincia:
                 MyXl.Application.Cells(Riga, xColonna).Select()
                 MyXl.Application.Cells(Riga, xColonna).Value = !desliv3
 
-                If Right(!liv2, 3) <> ".0" Then
+                If Right(!liv2, 2) <> ".0" Then
 
                     xColonna = xColonna + 1
                     MyXl.Application.Cells(Riga, xColonna).Select()
@@ -608,7 +618,7 @@ Ricomincia:
             ' column 15 and the amount in column 17.
             Riga = 1
 
-            Do While Not .EOF
+            Do While .State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not .EOF
                 Riga = Riga + 1
                 MyXl.Application.Cells(Riga, 15).Select()
                 MyXl.Application.Cells(Riga, 15).Value = .Fields("DataReport").Value
