@@ -71,15 +71,16 @@ Dim Colonna As Integer
 
                     MyXl.Application.Cells(Riga, 1).Select()
 
-                    ' Riga is not advanced, so the liv2 code and description replace the liv1 ones
-                    ' in columns 1 and 2 of row 13.
+                    ' Riga is advanced, so the liv2 code and description go on the row below the
+                    ' liv1 ones.
+                    Riga = Riga + 1
                     MyXl.Application.Cells(Riga, 1).Value = rrcd1.Fields("liv2").Value
                     MyXl.Application.Cells(Riga, 2).Value = rrcd1.Fields("desliv2").Value
 
 
-                    ' Only this first heading sets Riga1Somma and Riga2Somma to the same row.
-                    ' Later headings set Riga2Somma one row below, so their closing subtotal is
-                    ' written even when no detail row followed.
+                    ' This heading and each account heading set Riga1Somma and Riga2Somma to the
+                    ' same row. Sub-account headings set Riga2Somma one row below, so their closing
+                    ' subtotal is written even when no detail row followed.
                     Riga1Somma = Riga
                     Riga2Somma = Riga
 
@@ -200,7 +201,7 @@ Dim Colonna As Integer
 
 
                     Riga1Somma = Riga
-                    Riga2Somma = Riga + 1
+                    Riga2Somma = Riga
 
                     ' memoria_SConto keeps the previous sub-account here. The next record whose
                     ' liv2 differs from it goes through the sub-account branch and gets its own
@@ -482,7 +483,7 @@ Dim Colonna As Integer
 
             z2 = z2 + 1
             ArrayRigheTotaliMastri(z2) = Riga2Somma + 1
-            For i = 1 To 16
+            For i = 1 To 19
                 MyXl.Application.Cells(Riga2Somma + 1, i).Select()
                 MyXl.Application.Cells(Riga2Somma + 1, i).Font.Bold = True
 
@@ -603,7 +604,7 @@ Dim Colonna As Integer
                     MyXl.Application.Cells(Riga, Colonna).Value = "Annualità dal " & rrcd1.Fields("DataInizio").Value & _
                         " al " & rrcd1.Fields("DataFine").Value
                 Case Else
-                    MyXl.Application.Cells(Riga, Colonna).Value = "Period between dal " & rrcd1.Fields("DataInizio").Value & _
+                    MyXl.Application.Cells(Riga, Colonna).Value = "Period between " & rrcd1.Fields("DataInizio").Value & _
                         " and " & rrcd1.Fields("DataFine").Value
 
 
@@ -673,6 +674,7 @@ Dim Colonna As Integer
             ' that failed.
             On Error GoTo vediamo
             .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+            If .State <> ADODB.ObjectStateEnum.adStateOpen Then Exit Sub
 
             ' Report dates go from row 2 downward, one per date, with the date in column 15 and
             ' the amount in column 17. From the twelfth date on, they reach row 13 and the account
