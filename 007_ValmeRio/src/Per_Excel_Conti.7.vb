@@ -19,9 +19,9 @@ Partial Module Per_Excel_Conti
             Loop
             Select Case Id_LinguaClient
                 Case "IT"
-                    MyXl.Application.Cells(Riga, 5).Value = "Totale  " & memoria_Mastro
+                    MyXl.Application.Cells(Riga, 1).Value = "Totale  " & memoria_Mastro
                 Case Else
-                    MyXl.Application.Cells(Riga, 5).Value = "Total  " & memoria_Mastro
+                    MyXl.Application.Cells(Riga, 1).Value = "Total  " & memoria_Mastro
             End Select
             ' Builds one formula per column from the rows in ArrayRigheTotaliMastri(1..z1). For
             ' example, z1 = 2 with rows 12 and 20 gives "=E12+E20" in column E, and the same for
