@@ -109,12 +109,19 @@ Module Per_Excel_Conti
                 ContoFine = Stringa
             End If
 
-            TblInput += " AND "
-            TblInput += " (conti.contoreport BETWEEN N'" & Replace(ContoInizio, "'", "''") & "'"
-            TblInput += " AND N'" & Replace(ContoFine, "'", "''") & "'"
-            TblInput += " ) "
+            sql &= vbCrLf & " AND "
+            sql &= vbCrLf & " (conti.contoreport BETWEEN N'" & Replace(ContoInizio, "'", "''") & "'"
+            sql &= vbCrLf & " AND N'" & Replace(ContoFine, "'", "''") & "'"
+            sql &= vbCrLf & " ) "
         End If
 
+
+        If IsNt(Id_Valuta) = False Then
+            sql &= vbCrLf & " AND"
+            sql &= vbCrLf & " (" & NomeContabilità & ".IDValuta = "
+            sql &= CLng(Id_Valuta)
+            sql &= vbCrLf & ")"
+        End If
 
         If IsNt(Id_Progetto) = False Then
             sql &= vbCrLf & " AND "
@@ -179,7 +186,7 @@ Module Per_Excel_Conti
         End If
 
         If Not IsNt(Id_SedeAmm) Or Not IsNt(RaggruppaSedeAmm) Then
-            sql &= vbCrLf & " , B.città as SedeAmministrativa"
+            sql &= vbCrLf & " , B.città"
         End If
 
 
@@ -207,7 +214,7 @@ Module Per_Excel_Conti
         End If
 
         If Not IsNt(Id_SedeAmm) Or Not IsNt(RaggruppaSedeAmm) Then
-            sql &= vbCrLf & " , B.città as SedeAmministrativa"
+            sql &= vbCrLf & " , B.città"
         End If
 
         sql &= vbCrLf & ",  gruppicoge.idgruppi"
