@@ -48,8 +48,8 @@ Partial Module Per_excel
 
         ExportRsetInXls("A5", sql)
         ' The range starts at row 4, one above the export anchor, so Subtotal takes row 4 as its
-        ' header row. With 10 rows it is "A4:U13".
-        Stringa = "A4:U" & (N_RigheRset + 3)
+        ' header row and the data as rows 5 to N+4. With 10 rows it is "A4:U14".
+        Stringa = "A4:U" & (N_RigheRset + 4)
         MyXl.Application.Visible = True
         MyXl.Application.Cells(2, 1).select
         If Not IsNt(N_RigheRset) Then
