@@ -12,14 +12,14 @@ Partial Module Per_excel
             ' stampo il totale del periodo di conto 
             Riga += 1
             ' Sums cover the account's rows above the total row. Example: RigaInizioConto = 10 and
-            ' Riga now 15 give "=sum(C10:C14)" written into C15.
-            Stringa = "=sum(C" & RigaInizioConto & ":C" & Riga - 1 & ")"
+            ' Riga now 15 give "=subtotal(9,C10:C14)" written into C15.
+            Stringa = "=subtotal(9,C" & RigaInizioConto & ":C" & Riga - 1 & ")"
             MyXl.Application.Cells(Riga, 3).Value = Stringa
-            Stringa = "=sum(D" & RigaInizioConto & ":D" & Riga - 1 & ")"
+            Stringa = "=subtotal(9,D" & RigaInizioConto & ":D" & Riga - 1 & ")"
             MyXl.Application.Cells(Riga, 4).Value = Stringa
-            Stringa = "=sum(E" & RigaInizioConto & ":E" & Riga - 1 & ")"
+            Stringa = "=subtotal(9,E" & RigaInizioConto & ":E" & Riga - 1 & ")"
             MyXl.Application.Cells(Riga, 5).Value = Stringa
-            Stringa = "=sum(F" & RigaInizioConto & ":F" & Riga - 1 & ")"
+            Stringa = "=subtotal(9,F" & RigaInizioConto & ":F" & Riga - 1 & ")"
             MyXl.Application.Cells(Riga, 6).Value = Stringa
             MyXl.Application.Cells(Riga, 2).Value = "Totale  " & MemoryConto
 
@@ -51,13 +51,13 @@ Partial Module Per_excel
                 End With
             Next
 
-            Stringa = "=sum(C" & RigaInizioMastro & ":C" & Riga - 1 & ")"
+            Stringa = "=subtotal(9,C" & RigaInizioMastro & ":C" & Riga - 1 & ")"
             MyXl.Application.Cells(Riga, 3).Value = Stringa
-            Stringa = "=sum(D" & RigaInizioMastro & ":D" & Riga - 1 & ")"
+            Stringa = "=subtotal(9,D" & RigaInizioMastro & ":D" & Riga - 1 & ")"
             MyXl.Application.Cells(Riga, 4).Value = Stringa
-            Stringa = "=sum(E" & RigaInizioMastro & ":E" & Riga - 1 & ")"
+            Stringa = "=subtotal(9,E" & RigaInizioMastro & ":E" & Riga - 1 & ")"
             MyXl.Application.Cells(Riga, 5).Value = Stringa
-            Stringa = "=sum(F" & RigaInizioMastro & ":F" & Riga - 1 & ")"
+            Stringa = "=subtotal(9,F" & RigaInizioMastro & ":F" & Riga - 1 & ")"
             MyXl.Application.Cells(Riga, 6).Value = Stringa
             MyXl.Application.Cells(Riga, 2).Value = "Totale  " & memoryMastro
             Riga += 1
@@ -82,13 +82,13 @@ Partial Module Per_excel
                     .ColorIndex = 44
                 End With
             Next
-            Stringa = "=sum(C" & RigaInizioQuadro & ":C" & Riga - 1 & ")"
+            Stringa = "=subtotal(9,C" & RigaInizioQuadro & ":C" & Riga - 1 & ")"
             MyXl.Application.Cells(Riga, 3).Value = Stringa
-            Stringa = "=sum(D" & RigaInizioQuadro & ":D" & Riga - 1 & ")"
+            Stringa = "=subtotal(9,D" & RigaInizioQuadro & ":D" & Riga - 1 & ")"
             MyXl.Application.Cells(Riga, 4).Value = Stringa
-            Stringa = "=sum(E" & RigaInizioQuadro & ":E" & Riga - 1 & ")"
+            Stringa = "=subtotal(9,E" & RigaInizioQuadro & ":E" & Riga - 1 & ")"
             MyXl.Application.Cells(Riga, 5).Value = Stringa
-            Stringa = "=sum(F" & RigaInizioQuadro & ":F" & Riga - 1 & ")"
+            Stringa = "=subtotal(9,F" & RigaInizioQuadro & ":F" & Riga - 1 & ")"
             MyXl.Application.Cells(Riga, 6).Value = Stringa
             MyXl.Application.Cells(Riga, 2).Value = "Totale  " & memoryQuadro
 

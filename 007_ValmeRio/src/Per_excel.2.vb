@@ -12,17 +12,18 @@ Partial Module Per_excel
             Riga = Riga + 1
 
             ' Account subtotal over the rows from RigaInizioConto to the row just above the total.
-            ' With RigaInizioConto = 10 and Riga = 15, row 15 gets =sum(C10:C14).
-            Stringa = "=sum(C" & RigaInizioConto & ":C" & Riga - 1 & ")"
+            ' With RigaInizioConto = 10 and Riga = 15, row 15 gets =subtotal(9,C10:C14), which the
+            ' group and section subtotals leave out.
+            Stringa = "=subtotal(9,C" & RigaInizioConto & ":C" & Riga - 1 & ")"
             MyXl.Application.Cells(Riga, 3).Value = Stringa
 
-            Stringa = "=sum(D" & RigaInizioConto & ":D" & Riga - 1 & ")"
+            Stringa = "=subtotal(9,D" & RigaInizioConto & ":D" & Riga - 1 & ")"
             MyXl.Application.Cells(Riga, 4).Value = Stringa
 
-            Stringa = "=sum(E" & RigaInizioConto & ":E" & Riga - 1 & ")"
+            Stringa = "=subtotal(9,E" & RigaInizioConto & ":E" & Riga - 1 & ")"
             MyXl.Application.Cells(Riga, 5).Value = Stringa
 
-            Stringa = "=sum(F" & RigaInizioConto & ":F" & Riga - 1 & ")"
+            Stringa = "=subtotal(9,F" & RigaInizioConto & ":F" & Riga - 1 & ")"
             MyXl.Application.Cells(Riga, 6).Value = Stringa
 
             MyXl.Application.Cells(Riga, 2).Value = "Totale  " & MemoryConto

@@ -136,14 +136,15 @@ errore:
         If Not IsNothing.IsNt(MemoryConto) And Not MemoryConto = rrcd1("sottogruppi").Value Then
             Riga = Riga + 1
             ' The sum covers the group's start row down to the row above the total. For example,
-            ' RigaInizioConto = 5 and Riga = 12 give "=sum(C5:C11)".
-            Stringa = "=sum(C" & RigaInizioConto & ":C" & Riga - 1 & ")"
+            ' RigaInizioConto = 5 and Riga = 12 give "=subtotal(9,C5:C11)", which the ledger and
+            ' section subtotals of PiedeAllegatoBilancio leave out.
+            Stringa = "=subtotal(9,C" & RigaInizioConto & ":C" & Riga - 1 & ")"
             MyXl.Application.Cells(Riga, 3).Value = Stringa
-            Stringa = "=sum(D" & RigaInizioConto & ":D" & Riga - 1 & ")"
+            Stringa = "=subtotal(9,D" & RigaInizioConto & ":D" & Riga - 1 & ")"
             MyXl.Application.Cells(Riga, 4).Value = Stringa
-            Stringa = "=sum(E" & RigaInizioConto & ":E" & Riga - 1 & ")"
+            Stringa = "=subtotal(9,E" & RigaInizioConto & ":E" & Riga - 1 & ")"
             MyXl.Application.Cells(Riga, 5).Value = Stringa
-            Stringa = "=sum(F" & RigaInizioConto & ":F" & Riga - 1 & ")"
+            Stringa = "=subtotal(9,F" & RigaInizioConto & ":F" & Riga - 1 & ")"
             MyXl.Application.Cells(Riga, 6).Value = Stringa
             MyXl.Application.Cells(Riga, 2).Value = "Totale  " & MemoryConto
             ' The bold range follows the recordset's field count, not the six columns summed
