@@ -215,6 +215,15 @@ chiudo:
                 Do While Not rrcd1.EOF
                     i = CInt(i + 1)
 
+                    ' A subgroup that ends here is closed first, so its total stays above the
+                    ' headings of a new category or group. The total goes in column D.
+                    If Not (MemoryConto = rrcd1.Fields("sottogruppi").Value) And Not (IsNothing.IsNt(MemoryConto)) Then
+                        i = CInt(i + 1)
+                        Stringa = "=sum(C" & IndiceRaggruppoS & ":C" & i & ")"
+                        MyXl.Application.Cells(i, 4).Value = Stringa
+                        MyXl.Application.Cells(i, 2).Value = "Totale  " & MemoryConto
+                        MemoryConto = ""
+                    End If
 
                     ' Fields(1) is Natura, the category. When it changes, the previous category is
                     ' closed with a total in column E.
@@ -224,6 +233,20 @@ chiudo:
                         i = CInt(i + 1)
                         i = CInt(i + 1)
                         If Not (IsNothing.IsNt(gruppi)) Then
+
+                            ' A group that ends together with the category is closed above the
+                            ' category total.
+                            If Not (memoryMastro = rrcd1.Fields("gruppi").Value) Then
+                                For N = 1 To rrcd1.Fields.Count() - 1
+
+                                    MyXl.Application.Cells(i - 2, N).Font.Bold = True
+                                Next
+                                Stringa = "=sum(C" & IndiceRaggruppo & ":C" & (i - 2) & ")"
+                                MyXl.Application.Cells(i - 2, 4).Value = Stringa
+                                MyXl.Application.Cells(i - 2, 2).Value = "Totale  " & memoryMastro
+                                memoryMastro = ""
+                                IndiceRaggruppo = i + 1
+                            End If
 
                             For N = 1 To rrcd1.Fields.Count() - 1
 
@@ -325,7 +348,7 @@ chiudo:
                             ' The next group's range starts below its total, so sums never include
                             ' an earlier group's rows.
                             IndiceRaggruppo = i + 1
-                        Else
+                        ElseIf IndiceRaggruppo = 0 Then
                             IndiceRaggruppo = 3
                         End If
                         memoryMastro = rrcd1.Fields("gruppi").Value
@@ -346,22 +369,10 @@ chiudo:
 
                     End If
 
-                    ' A subgroup total is written only once MemoryConto already holds a subgroup.
-                    ' The total goes in column D, like the group totals.
-                    If Not (MemoryConto = rrcd1.Fields("sottogruppi").Value) And Not (IsNothing.IsNt(MemoryConto)) Then
+                    ' A new subgroup gets its heading; its sum range starts there.
+                    If Not (MemoryConto = rrcd1.Fields("sottogruppi").Value) Then
 
                         i = CInt(i + 1)
-                        If Not (IsNothing.IsNt(MemoryConto)) Then
-                            Stringa = "=sum(C" & IndiceRaggruppoS & ":C" & i & ")"
-
-                            MyXl.Application.Cells(i, 4).Value = Stringa
-
-                            MyXl.Application.Cells(i, 2).Value = "Totale  " & MemoryConto
-
-                            IndiceRaggruppoS = i + 1
-                        Else
-                            IndiceRaggruppoS = 3
-                        End If
                         MemoryConto = rrcd1.Fields("sottogruppi").Value
                         For N = 1 To rrcd1.Fields.Count() - 1
 
@@ -373,6 +384,7 @@ chiudo:
                         MyXl.Application.Cells(i, 2).Value = rrcd1.Fields("sottogruppi").Value
                         MyXl.Application.Cells(i, 1).Font.Bold = True
                         MyXl.Application.Cells(i, 2).Font.Bold = True
+                        IndiceRaggruppoS = i
 
                     End If
                     ' Field 6 (Dettagli) goes to column B and field 7 (Importo) to column C.
@@ -401,6 +413,40 @@ chiudo:
 
                     .MoveNext()
                 Loop
+                ' After the last row the open subgroup, group and category are closed.
+                i = CInt(i + 2)
+                If Not (IsNothing.IsNt(MemoryConto)) Then
+                    For N = 1 To rrcd1.Fields.Count() - 1
+                        MyXl.Application.Cells(i, N).Font.Bold = True
+                    Next
+                    Stringa = "=sum(C" & IndiceRaggruppoS & ":C" & i & ")"
+                    MyXl.Application.Cells(i, 4).Value = Stringa
+                    MyXl.Application.Cells(i, 2).Value = "Totale  " & MemoryConto
+                    i = CInt(i + 1)
+                End If
+                For N = 1 To rrcd1.Fields.Count() - 1
+                    MyXl.Application.Cells(i, N).Font.Bold = True
+                    MyXl.Application.Cells(i + 2, N).Font.Bold = True
+                Next
+                Stringa = "=sum(C" & IndiceRaggruppo & ":C" & i & ")"
+                MyXl.Application.Cells(i, 4).Value = Stringa
+                MyXl.Application.Cells(i, 2).Value = "Totale  " & memoryMastro
+                i = CInt(i + 2)
+                Stringa = "=sum(C" & IndiceRaggruppoC & ":C" & i & ")"
+                MyXl.Application.Cells(i, 5).Value = Stringa
+                MyXl.Application.Cells(i, 2).Value = "Totale  " & gruppi
+                If gruppi = "Patrimonio Passivo" Or gruppi = "Proventi" Then
+                    For N = 1 To rrcd1.Fields.Count() - 1
+                        MyXl.Application.Cells(i + 1, N).Font.Bold = True
+                    Next
+                    If gruppi = "Proventi" Then
+                        Stringa = "=E" & PosCellaInizio & "-E" & i
+                    Else
+                        Stringa = "=E" & PosCellausc & "-E" & i
+                    End If
+                    MyXl.Application.Cells(i + 1, 5).Value = Stringa
+                    MyXl.Application.Cells(i + 1, 2).Value = "Utile (Perdita) Esercizio  "
+                End If
             End If
         End With
 L3:
@@ -410,7 +456,7 @@ L3:
         ' Excel is hidden again before saving, after being made visible while the sheet was
         ' filled.
         MyXl.Application.Visible = False
-        Mid(INDIRIZZO, 1, 1) = "C"
+        INDIRIZZO = "C" & Mid(INDIRIZZO, 2)
         nomesalva = INDIRIZZO & "Bilancio.xlsx"
         SalvaXls(nomesalva)
         Exit Sub
