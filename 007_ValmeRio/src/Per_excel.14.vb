@@ -34,7 +34,7 @@ Partial Module Per_excel
 ChkErrore:
         Stringa = Err.Number
 
-        ' Error 361 and any other error code fall through to aggiungi, and the import goes on.
+        ' Error 361 and any other error code resume at aggiungi, and the import goes on.
         Select Case Err.Number
             Case 440
                 iTries = iTries + 1
@@ -47,20 +47,23 @@ ChkErrore:
                 End If
                 On Error Resume Next
                 MsgBox("File locked ???")
+                CloseExcel()
                 xlBook = Nothing
                 MyXl = Nothing
                 Exit Sub
             Case 361
         End Select
+        Resume aggiungi
 
 aggiungi:
-        ' From here on, an unhandled error jumps to Dichiarazionee_conformita, which skips closing
-        ' the recordset.
+        ' Until the recordset is open, an unhandled error jumps to Dichiarazionee_conformita, which
+        ' skips closing the recordset.
         On Error GoTo Dichiarazionee_conformita
         MyXl.Application.Visible = True
 
         j = 1
         rrcd1.Open("TmpCambiUN" & NomePc, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+        On Error GoTo Chiudi_tabella
         ' Row 1 is never read. The upper bound of 20000 fits in a Short.
         For i = 2 To 20000
             If MyXl.Application.Cells(i, 1).Value = " " Or
@@ -160,11 +163,13 @@ ChkErrore:
                 End If
                 On Error Resume Next
                 MsgBox("File locked ???")
+                CloseExcel()
                 xlBook = Nothing
                 MyXl = Nothing
                 Exit Sub
             Case 361
         End Select
+        Resume aggiungi
 
 aggiungi:
         On Error GoTo Dichiarazionee_conformita
@@ -174,6 +179,7 @@ aggiungi:
         ' verofalso False tells the caller that no sheet name was available to import from.
         If IsNt(NomeTabExc) Then
             verofalso = False
+            CloseExcel()
             Exit Sub
         End If
 
@@ -211,6 +217,7 @@ aggiungi:
         EseguiSqlComm("Delete  From TempPpTt" & NomePc)
         j = 1
         rrcd1.Open("TempPpTt" & NomePc, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+        On Error GoTo Chiudi_tabella
         ' Data begins at row 3.
         For i = 3 To 1000
             If MyXl.Application.Cells(i, 8).Value = " " Or
