@@ -40,13 +40,14 @@ Partial Module Per_excel
 
         On Error GoTo L4
         iTries = 0
-        On Error GoTo L5
+        On Error GoTo L6
         GetExcel(txtFile)
 
 
         FocusSheet("Contabilitaprogetto")
         GoTo L1
 
+L6:
         Stringa = CStr(Err.Number)
         Select Case Err.Number
             Case 440
@@ -55,17 +56,20 @@ Partial Module Per_excel
                 If iTries < 25 Then
                     On Error Resume Next
                     xlBook = MyXl.Workbooks.Open(txtFile)
+                    On Error GoTo L6
                     Resume
                 End If
                 On Error Resume Next
 
                 MsgBox("File locked ???")
+                CloseExcel()
                 xlBook = Nothing
                 MyXl = Nothing
                 Exit Sub
 
             Case 361
         End Select
+        Resume L1
 
 L1:
         On Error GoTo L3
@@ -169,6 +173,7 @@ L2:
 ' Reached both by falling through and through any error after L1, so Excel is always hidden and
 ' closed.
 L3:
+        If rrcd1.State = ADODB.ObjectStateEnum.adStateOpen Then rrcd1.Close()
         MyXl.Application.Visible = False
         CloseExcel()
         On Error Resume Next
