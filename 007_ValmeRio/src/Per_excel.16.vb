@@ -77,12 +77,14 @@ L0:
                 Else
                     On Error Resume Next
                     MsgBox("File locked ???")
+                    CloseExcel()
                     xlBook = Nothing
                     MyXl = Nothing
                     Exit Sub
                 End If
             Case 361
         End Select
+        Resume L1
 L1:
         On Error GoTo L3
         FocusSheet("Expat")
@@ -321,9 +323,11 @@ L1:
                     inn = inn + 1
                     rrcd1.Fields("Curr").Value = Trim(MyXl.Application.Cells(rg, inn).Value)
                     inn = inn + 1
-                    rrcd1.Fields("salario").Value = Trim(MyXl.Application.Cells(rg, inn).Value)
+                    rrcd1.Fields("salario").Value = 0
+                    If Not IsNothing.IsNt(Trim(MyXl.Application.Cells(rg, inn).Value)) Then rrcd1.Fields("salario").Value = Trim(MyXl.Application.Cells(rg, inn).Value)
                     inn = inn + 1
-                    rrcd1.Fields("Diaria").Value = Trim(MyXl.Application.Cells(rg, inn).Value)
+                    rrcd1.Fields("Diaria").Value = 0
+                    If Not IsNothing.IsNt(Trim(MyXl.Application.Cells(rg, inn).Value)) Then rrcd1.Fields("Diaria").Value = Trim(MyXl.Application.Cells(rg, inn).Value)
                     inn = inn + 1
                     rrcd1.Fields("DataInizio").Value = Trim(MyXl.Application.Cells(rg, inn).Value)
                     inn = inn + 1
@@ -397,6 +401,7 @@ L1:
                     If IsNothing.IsNt(rrcd1.Fields("Mese10").Value) Then rrcd1.Fields("Mese10").Value = 0
                     If IsNothing.IsNt(rrcd1.Fields("Mese11").Value) Then rrcd1.Fields("Mese11").Value = 0
                     If IsNothing.IsNt(rrcd1.Fields("Mese12").Value) Then rrcd1.Fields("Mese12").Value = 0
+                    rrcd1.Fields("importo").Value = CDbl(rrcd1.Fields("mese1").Value) + CDbl(rrcd1.Fields("mese2").Value) + CDbl(rrcd1.Fields("mese3").Value) + CDbl(rrcd1.Fields("mese4").Value) + CDbl(rrcd1.Fields("Mese5").Value) + CDbl(rrcd1.Fields("Mese6").Value) + CDbl(rrcd1.Fields("Mese7").Value) + CDbl(rrcd1.Fields("Mese8").Value) + CDbl(rrcd1.Fields("Mese9").Value) + CDbl(rrcd1.Fields("Mese10").Value) + CDbl(rrcd1.Fields("Mese11").Value) + CDbl(rrcd1.Fields("Mese12").Value)
                     MyXl.Application.Cells(rg, 1).Select()
 
 
@@ -427,7 +432,7 @@ L1:
 
         sql = sql & vbCrLf & " not titolobreve > '0'"
         sql = sql & vbCrLf & " and  not sede > '0'"
-        sql = sql & vbCrLf & " and not  (mese1+mese2+mese3+mese4+mese5+Mese6+mese7+mese8+mese9+Mese10+mese11+mese12+Precedente+Successivo) > 0 "
+        sql = sql & vbCrLf & " and not  (mese1+mese2+mese3+mese4+mese5+Mese6+mese7+mese8+mese9+Mese10+mese11+mese12) > 0 "
         sql = sql & vbCrLf & " and not  (salario+diaria)>0 "
 
         EseguiSqlComm(sql)
@@ -485,7 +490,7 @@ L1:
                     rrcd2.Fields("ContrMae").Value = 0
                     rrcd2.Fields("Donazione").Value = 0
                     rrcd2.Fields("Annullamento").Value = 0
-                    If Not IsNothing.IsNt(.Fields("chiuso").Value) And Not .Fields("chiuso").Value Like "N*" Then
+                    If Not IsNothing.IsNt(.Fields("chiuso").Value) AndAlso CBool(.Fields("chiuso").Value) Then
                         rrcd2.Fields("Annullamento").Value = True
                     End If
                     rrcd2.Fields("Anno").Value = .Fields("Anno").Value
@@ -514,7 +519,7 @@ L1:
                     ' over all of this contact's personnel rows, in every year.
                     rrcd2.Fields("DataFunzione").Value = CaricaLikeValore("personale", "Min(DataStart)", "idcontatto", rrcd2.Fields("idContatto").Value)
                     rrcd2.Fields("CessateFunzioni").Value = CaricaLikeValore("personale", "Max(datafine)", "idcontatto", rrcd2.Fields("idContatto").Value)
-                    If Not CDate(rrcd2.Fields("DataFine").Value) > CDate(rrcd2.Fields("CessateFunzioni").Value) Then
+                    If Not IsNt(rrcd2.Fields("DataFine").Value) AndAlso CDate(rrcd2.Fields("DataFine").Value) > CDate(rrcd2.Fields("CessateFunzioni").Value) Then
                         rrcd2.Fields("CessateFunzioni").Value = rrcd2.Fields("DataFine").Value
                     End If
                     rrcd2.Update()
