@@ -50,6 +50,7 @@ L0:
                 On Error Resume Next
 
                 MsgBox("File locked ???")
+                CloseExcel()
 
                 xlBook = Nothing
                 MyXl = Nothing
@@ -60,6 +61,7 @@ L0:
             Case 361
 
         End Select
+        Resume L1
 
 L1:
 
@@ -249,6 +251,7 @@ L2:
 
 ' Errors while reading the sheet jump here, which skips the update step and closes Excel.
 L3:
+        If (rrcd1.State And ADODB.ObjectStateEnum.adStateOpen) <> 0 Then rrcd1.Close()
         MyXl.Visible = False
         CloseExcel()
         On Error Resume Next
