@@ -6,6 +6,7 @@ Partial Module Per_excel
     Public Sub Importa_ExcelPD(ByRef txtFile As String, ByRef C_Progetto As Double, ByRef verofalso As Boolean)
         Dim castle As Short
         Dim riga As Short
+        Dim rigaErrata As Boolean
 
         Righe_saltate = 0
         verofalso = True
@@ -37,12 +38,23 @@ ErroreOpen:
                 End If
                 On Error Resume Next
                 MsgBox("File locked ???")
+                CloseExcel()
                 xlBook = Nothing
                 MyXl = Nothing
                 Exit Sub
             Case 361
-                Resume
+                iTries = iTries + 1
+                If iTries < 25 Then
+                    Resume
+                End If
+                MsgBox(Err.Description & " Err " & Str(Err.Number) & " in Import Rif da EXCEL")
+                On Error Resume Next
+                CloseExcel()
+                xlBook = Nothing
+                MyXl = Nothing
+                Exit Sub
         End Select
+        Resume 1603
 
 1603:
 
@@ -58,7 +70,8 @@ ErroreOpen:
                 Righe_saltate = Righe_saltate + 1
                 GoTo Salta
             End If
-            On Error GoTo SaltaRiga
+            On Error GoTo SaltaRigaErr
+            rigaErrata = False
             rrcd1.AddNew()
             MyXl.Application.Cells(riga, 1).Select()
 
@@ -111,7 +124,11 @@ ErroreOpen:
                 End Select
             Next
 
-            Cn_rcd1Update(rrcd1)
+            If rigaErrata Then
+                rrcd1.CancelUpdate()
+            Else
+                Cn_rcd1Update(rrcd1)
+            End If
 salta:
             If Righe_saltate > 500 Then
                 Exit For
@@ -135,6 +152,9 @@ SaltaRiga:
 
 
         Exit Sub
+SaltaRigaErr:
+        rigaErrata = True
+        Resume Next
 Errorgesty:
         Resume Next
 Errorgesty1:
