@@ -67,16 +67,16 @@ Partial Module Per_excel
                 Next
 
 
-                Stringa = "=sum(C" & RigaInizioMastro & ":C" & Riga - 1 & ")"
+                Stringa = "=subtotal(9,C" & RigaInizioMastro & ":C" & Riga - 1 & ")"
                 MyXl.Application.Cells(Riga, 3).Value = Stringa
 
-                Stringa = "=sum(D" & RigaInizioMastro & ":D" & Riga - 1 & ")"
+                Stringa = "=subtotal(9,D" & RigaInizioMastro & ":D" & Riga - 1 & ")"
                 MyXl.Application.Cells(Riga, 4).Value = Stringa
 
-                Stringa = "=sum(E" & RigaInizioMastro & ":E" & Riga - 1 & ")"
+                Stringa = "=subtotal(9,E" & RigaInizioMastro & ":E" & Riga - 1 & ")"
                 MyXl.Application.Cells(Riga, 5).Value = Stringa
 
-                Stringa = "=sum(F" & RigaInizioMastro & ":F" & Riga - 1 & ")"
+                Stringa = "=subtotal(9,F" & RigaInizioMastro & ":F" & Riga - 1 & ")"
                 MyXl.Application.Cells(Riga, 6).Value = Stringa
 
                 MyXl.Application.Cells(Riga, 2).Value = "Totale  " & memoryMastro
