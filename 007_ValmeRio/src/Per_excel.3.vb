@@ -160,6 +160,7 @@ Partial Module Per_excel
             rrcd2.Close()
          End If
 ultima1:
+         On Error GoTo -1
          On Error Resume Next
          rrcd0.MoveNext()
       Loop
