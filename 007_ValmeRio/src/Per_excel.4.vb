@@ -223,8 +223,7 @@ Partial Module Per_excel
         m = m + 1
         MyXl.Application.Cells(2, m + 1).Value = "Balance"
 
-        ' From here on, any error resumes at the next statement. A failed lookup or write leaves
-        ' that cell with the raw field value already written, and the export carries on. Errors
+        ' From here on, any error is raised again to the caller and the export stops. Errors
         ' raised before this line are not handled here.
         On Error GoTo GestioneErrore
 
@@ -426,7 +425,7 @@ Partial Module Per_excel
 
         Exit Sub
 GestioneErrore:
-        Resume Next
+        Err.Raise(Err.Number, Err.Source, Err.Description)
 
     End Sub
 
