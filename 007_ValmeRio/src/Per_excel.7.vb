@@ -13,7 +13,7 @@ Partial Module Per_excel
         Dim SommaIdgruppi As String
         Dim Sommacodice As String
         MemoryConto = ""
-        Sommaconteggio = ""
+        Sommaconteggio = 0
         memoryQuadro = ""
         MyXl.Application.Visible = False
         ' Excel stays hidden while the target sheet is focused and is shown again before cells are
@@ -204,7 +204,7 @@ Partial Module Per_excel
                         MyXl.Application.Cells(i, N + 1).Value = .Fields(N).Value
                     Next N
                     For N = 0 To .Fields.Count - 1
-                        MyXl.Application.Cells(i + 1, N + 1).Value = .Fields(N).Value
+                        MyXl.Application.Cells(i, N + 1).Value = .Fields(N).Value
                     Next N
                     ' After the loops N equals Fields.Count + 1. That value sets the subtotal and
                     ' label columns on later break rows.
