@@ -438,7 +438,7 @@ Partial Module Per_excel
 
         ' Excel is hidden again before the workbook is saved.
         MyXl.Application.Visible = False
-        Mid(Msg, 1, 1) = "C"
+        Msg = "C" & Mid(Msg, 2)
         NomeFileBilancio = Msg & "Bilancio.xlsx"
         ' The save runs on every path, including the one where only the balance sheet was filled.
         SalvaXls(NomeFileBilancio)
