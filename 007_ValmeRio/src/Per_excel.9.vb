@@ -412,7 +412,7 @@ Partial Module Per_excel
         MyXl.Application.Visible = False ' nascondo excel
 
         ' mi preparo per salvare excel
-        Mid(lettera, 1, 1) = "C"
+        lettera = "C"
 
         PathPerNumPag2 = lettera & "Bilancio.xlsx"
         SalvaXls(PathPerNumPag2)
