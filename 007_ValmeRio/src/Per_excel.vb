@@ -58,11 +58,11 @@ Partial Module Per_excel
                     ContaLivelli = ContaLivelli + 1
                     If ContaLivelli > 3 Then GoTo uscita
                     LivelloN = LivelloN + 1
-                    arrayLivelli(LivelloN) = iii
+                    arrayLivelli(LivelloN) = iii - 1
                 End If
             Next
             If rrcd30.EOF Then
-                Exit Sub
+                Exit While
             End If
         End While
 
