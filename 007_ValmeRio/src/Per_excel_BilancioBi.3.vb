@@ -1,8 +1,8 @@
 Partial Module Per_excel_BilancioBi
     Public Sub Crea_Excel_OneriNonRendicontabili(ByRef DataInizio As Date, ByRef DataFine As Date)
-        ' From here on, any failing Excel or ADO call is skipped and execution goes on with the
-        ' next statement.
-        On Error Resume Next
+        ' From here on, any failing Excel or ADO call closes the recordsets, hides Excel and is
+        ' passed on to the caller.
+        On Error GoTo Gestione_Errore
         Dim Stringa1 As String = ""
         Dim Stringa2 As String
         Dim Stringa3 As String = ""
@@ -161,12 +161,20 @@ Partial Module Per_excel_BilancioBi
         Close_rrcd()
 
         MyXl.Application.Visible = False
+        Exit Sub
+Gestione_Errore:
+        Dim NumeroErrore As Integer = Err.Number
+        Dim OrigineErrore As String = Err.Source
+        Dim DescrizioneErrore As String = Err.Description
+        Close_rrcd()
+        MyXl.Application.Visible = False
+        Err.Raise(NumeroErrore, OrigineErrore, DescrizioneErrore)
     End Sub
     ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
     ' stampa le rimanenze
     ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
     Public Sub Crea_Excel_Rimanenze(ByRef DataInizio As Date, ByRef DataFine As Date)
-        On Error Resume Next
+        On Error GoTo Gestione_Errore
         Dim Stringa1 As String = ""
         Dim Stringa2 As String
         Dim Stringa3 As String = ""
@@ -274,5 +282,13 @@ Partial Module Per_excel_BilancioBi
 
 
         MyXl.Application.Visible = False
+        Exit Sub
+Gestione_Errore:
+        Dim NumeroErrore As Integer = Err.Number
+        Dim OrigineErrore As String = Err.Source
+        Dim DescrizioneErrore As String = Err.Description
+        Close_rrcd()
+        MyXl.Application.Visible = False
+        Err.Raise(NumeroErrore, OrigineErrore, DescrizioneErrore)
     End Sub
 End Module
