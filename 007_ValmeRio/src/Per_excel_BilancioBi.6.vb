@@ -63,9 +63,10 @@ Partial Module Per_excel_BilancioBi
         TblInput += " ORDER BY "
         TblInput += " OrdineBilancio.IDMacro, "
         TblInput += " OrdineBilancio.Natura, "
+        TblInput += " bilanciomastri.descrizione, "
+        TblInput += " tipi_di_conto.TipoConto, "
         TblInput += " conti.idgruppi, "
         TblInput += " GruppiCogeRiclCee.Conto, "
-        TblInput += " bilanciomastri.descrizione, "
         TblInput += " ParzialeEuroConto desc "
 
         rrcd1.Open(TblInput, cn, 1, 2)
