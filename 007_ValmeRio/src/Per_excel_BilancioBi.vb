@@ -91,6 +91,8 @@ Partial Module Per_excel_BilancioBi
         TblInput += " ORDER BY "
         TblInput += " OrdineBilancio.IDMacro, "
         TblInput += " OrdineBilancio.Natura, "
+        TblInput += " bilanciomastri.descrizione, "
+        TblInput += " tipi_di_conto.TipoConto, "
         TblInput += " conti.idchiave , "
         TblInput += " conti.idgruppi, "
         TblInput += " GruppiCogeRiclCee.Conto, "
