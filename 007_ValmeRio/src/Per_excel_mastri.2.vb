@@ -53,8 +53,8 @@ Partial Module Per_excel_mastri
         End With
         passo1 = 0
         rst_templates = New ADODB.Recordset
-        ' From here any runtime error jumps to errori and ends the sub without raising, so the
-        ' remaining cells and borders are not written.
+        ' From here any runtime error jumps to errori, which closes the open recordsets and
+        ' raises the error to the caller, so the remaining cells and borders are not written.
         On Error GoTo errori
         rst_templates.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
         tblinput1 = "Select * from progetti where id = " & Id_Progetto
@@ -179,6 +179,7 @@ Partial Module Per_excel_mastri
 
         End While
         rst_templates.Close()
+        inizio1 = CShort(j3)
         ' j2 still holds the last column filled by the loop above, 43 (AQ) after any template row.
         xlSheet.Range("A7:" & Lettera(j2) & inizio1).Select()
         MyXl.Application.Selection.Borders(Microsoft.Office.Interop.Excel.XlBordersIndex.xlDiagonalDown).LineStyle = Microsoft.Office.Interop.Excel.Constants.xlNone
@@ -277,6 +278,9 @@ Partial Module Per_excel_mastri
 uscita:
         Exit Sub
 errori:
+        If (rst_templates.State And ADODB.ObjectStateEnum.adStateOpen) <> 0 Then rst_templates.Close()
+        If (rrcd0.State And ADODB.ObjectStateEnum.adStateOpen) <> 0 Then rrcd0.Close()
+        Err.Raise(Err.Number, Err.Source, Err.Description)
         Resume uscita
     End Sub
 End Module
