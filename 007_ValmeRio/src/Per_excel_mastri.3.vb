@@ -65,7 +65,7 @@ Partial Module Per_excel_mastri
         TotaleRiga = 0.0#
         NomeProgetto = 0
         rst = New ADODB.Recordset
-        ' From here any runtime error resumes at the next statement, so a failing query or cell
+        ' From here any runtime error resumes at the next statement, so a failing lookup or cell
         ' write leaves its cell empty instead of stopping the export.
         On Error GoTo Err1
         With rst
@@ -75,6 +75,7 @@ Partial Module Per_excel_mastri
             .CursorLocation = CursorLocationEnum.adUseClient
             .Open(TblInput, , CursorTypeEnum.adOpenUnspecified, LockTypeEnum.adLockUnspecified, )
         End With
+        If rst.State = ADODB.ObjectStateEnum.adStateClosed Then Exit Sub
         ultimorefnr = ""
         ritard = ""
         ritard1 = ""
@@ -174,6 +175,18 @@ Partial Module Per_excel_mastri
             End With
             rst.MoveNext()
         Loop
+        If Not IsNt(ultimorefnr) And ultimorefnr <> "" Then
+            sql = "select sum(importodepositi) as importodepositi from partitadoppia "
+            sql = sql & vbCrLf & " where numerotransazione = " & dd
+            sql = sql & vbCrLf & " and idsede = " & dde
+            sql = sql & vbCrLf & " and description like '%IGV%' and importodepositi > 0"
+            rrcd3.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+            Do While Not rrcd3.EOF
+                MyXl.Application.Cells(Riga, 17).Value = rrcd3.Fields("importodepositi").Value
+                rrcd3.MoveNext()
+            Loop
+            rrcd3.Close()
+        End If
         rst.Close()
         Exit Sub
 Err1:
