@@ -82,8 +82,8 @@ Partial Module Per_excel_mastri
 
         rsRendiconto = New ADODB.Recordset
         ' From here on, any error shows its message and Resume Next carries on with the following
-        ' statement. A failure then leaves a partly filled sheet instead of stopping. Errors from
-        ' the steps above reach the caller.
+        ' statement, so a failure leaves a partly filled sheet; a recordset that fails to open
+        ' ends the export. Errors from the steps above reach the caller.
         On Error GoTo Fine
 
         With rsRendiconto
@@ -93,6 +93,7 @@ Partial Module Per_excel_mastri
             .CursorLocation = ADODB.CursorLocationEnum.adUseClient
             .Open(TblInput)
         End With
+        If rsRendiconto.State = ADODB.ObjectStateEnum.adStateClosed Then Exit Sub
         Nprogetto = ""
         DescriptionPn = ""
         DescriptionPn1 = ""
@@ -593,12 +594,12 @@ Partial Module Per_excel_mastri
         TblInput = TblInput & " left join contatti on contatti.idcontatto =  " & NomeContabilità & ".idcontatto"
         TblInput = TblInput & " INNER JOIN valute "
         TblInput = TblInput & " ON valute.Id= " & NomeContabilità & ".IDValuta"
-        TblInput = TblInput & " WHERE"
+        TblInput = TblInput & " WHERE 1=1 "
         ' A row is selected when either its transaction date or its report date falls inside the
         ' period. A movement booked in one period and reported in another therefore appears in
         ' each of them.
         If Not IsNt(DataInizio) And Not IsNt(DataFine) Then
-            TblInput = TblInput & "  ("
+            TblInput = TblInput & " And  ("
             TblInput = TblInput & " ("
             TblInput = TblInput & " " & NomeContabilità & ".datatransazione between "
             DataComodo = DataInizio
@@ -646,8 +647,8 @@ Partial Module Per_excel_mastri
         TblInput = TblInput & " Conti.idprogetto,"
         TblInput = TblInput & " Contatti.Nomesocietà As Conto,"
         TblInput = TblInput & " Conti.ContoReport As [Budget Item],"
-        TblInput = TblInput & DataInizio & " as [Data Mov],"
-        TblInput = TblInput & DataInizio & " as [Data Report],"
+        TblInput = TblInput & " " & StringaData(DataInizio) & " as [Data Mov],"
+        TblInput = TblInput & " " & StringaData(DataInizio) & " as [Data Report],"
         TblInput = TblInput & " 0 as [N Trans],"
         TblInput = TblInput & "  'From previous period' as Desription,"
         TblInput = TblInput & "' ' as Ref_Nr,"
@@ -669,9 +670,9 @@ Partial Module Per_excel_mastri
         TblInput = TblInput & " ON valute.Id= " & NomeContabilità & ".IDValuta"
 
         'filtraggio  
-        TblInput = TblInput & " WHERE  "
+        TblInput = TblInput & " WHERE 1=1 "
         If Not IsNt(DataInizio) And Not IsNt(DataFine) Then
-            TblInput = TblInput & "  ("
+            TblInput = TblInput & " And  ("
             TblInput = TblInput & " ("
             TblInput = TblInput & " " & NomeContabilità & ".datatransazione < "
             TblInput = TblInput & StringaData(DataInizio)
@@ -682,6 +683,8 @@ Partial Module Per_excel_mastri
             TblInput = TblInput & StringaData(DataInizio)
             TblInput = TblInput & " )"
             TblInput = TblInput & " )"
+            TblInput = TblInput & " And Not ( " & NomeContabilità & ".datatransazione between " & StringaData(DataInizio) & " and " & StringaData(DataFine)
+            TblInput = TblInput & " Or " & NomeContabilità & ".DataReport between " & StringaData(DataInizio) & " and " & StringaData(DataFine) & " )"
         End If
         TblInput = TblInput & " And"
         TblInput = TblInput & " (("
@@ -725,6 +728,7 @@ Partial Module Per_excel_mastri
 
 
         rsRendiconto.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+        If rsRendiconto.State = ADODB.ObjectStateEnum.adStateClosed Then Exit Sub
 
 
         Do Until rsRendiconto.EOF
