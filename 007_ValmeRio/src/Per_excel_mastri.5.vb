@@ -71,6 +71,7 @@ Partial Module Per_excel_mastri
             .CursorLocation = ADODB.CursorLocationEnum.adUseClient
             .Open(TblInput)
         End With
+        If Rst.State = ADODB.ObjectStateEnum.adStateClosed Then Exit Sub
         Dim NomeProgetto As String
         Dim ProjectNumber As String
         Dim ProjectLocation As String
@@ -437,6 +438,7 @@ Partial Module Per_excel_mastri
             MyXl.Application.Cells(riga, B2).Font.ColorIndex = 2
             MyXl.Application.Cells(riga, B2).Font.Size = 14
         Next
+        If Rst.State = ADODB.ObjectStateEnum.adStateOpen Then Rst.Close()
         Exit Sub
 ErrGrid:
         MsgBox(Err.Description)
