@@ -78,10 +78,11 @@ Partial Module Per_excel_mastri
 
         rst = New ADODB.Recordset
 
-        ' From here on any runtime error, including a failed query, a missing field or a failed
-        ' cell write, resumes at the statement after the one that failed. The export therefore
-        ' keeps going and leaves gaps instead of stopping. The handler sits after Exit Sub, so
-        ' normal flow never reaches it.
+        ' From here on any runtime error, such as a missing field or a failed cell write,
+        ' resumes at the statement after the one that failed. The export therefore keeps going
+        ' and leaves gaps instead of stopping. An error while the main recordset is closed, such
+        ' as a failed query, ends the export instead. The handler sits after Exit Sub, so normal
+        ' flow never reaches it.
         On Error GoTo ConvertiMouse
         With rst
             .let_activeconnection(cn)
@@ -378,7 +379,7 @@ Partial Module Per_excel_mastri
 
             T = T + 1
             If IsNt(MyXl.Application.Cells.Item(C, T - 2).Value) = False Then
-                Stringa = "=RC[-3]/RC[-2]"
+                Stringa = "=RC[-4]/RC[-2]"
             Else
                 Stringa = "1"
             End If
@@ -401,13 +402,12 @@ Partial Module Per_excel_mastri
             T = T + 1
             MyXl.Application.Cells.Item(C, T).Value = rst.Fields(15).Value
 
-            ' Only the first matching partitadoppia row is used. The column advances only when a
-            ' match exists. When this lookup finds nothing, the next lookup's values land one
-            ' column further left.
+            ' Only the first matching partitadoppia row is used. The column advances even when
+            ' nothing matches, so the next lookup's values keep their columns.
             rrcd5.Open("select * from partitadoppia where numerotransazione =" & rst00.Fields(5).Value & " and idsede =" & rst00.Fields("idsede").Value, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+            T = T + 1
 
             If rrcd5.EOF = False Then
-                T = T + 1
 
                 MyXl.Application.Cells.Item(C, T).Value = CaricaValoriControlli.CaricaValore("progetti", "titolobreve", "id", rrcd5.Fields("idprogettorendiconto").Value)
 
@@ -793,7 +793,7 @@ Partial Module Per_excel_mastri
                 MyXl.Application.Cells.Item(C, 9).Value = Stringa
                 MyXl.Application.Cells.Item(C, 9).Font.Bold = True
 
-                MyXl.Application.Cells.Item(C, 11).Value = Stringa
+                MyXl.Application.Cells.Item(C, 11).Value = "=SUM(R[-" & k & "]C[-1]:R[-1]C[-1])"
                 MyXl.Application.Cells.Item(C, 11).Font.Bold = True
 
                 PosizAutom = C
@@ -881,7 +881,7 @@ Partial Module Per_excel_mastri
                 MyXl.Application.Cells.Item(C, 9).Value = Stringa
                 MyXl.Application.Cells.Item(C, 9).Font.Bold = True
 
-                MyXl.Application.Cells.Item(C, 11).Value = Stringa
+                MyXl.Application.Cells.Item(C, 11).Value = "=SUM(R[-" & k & "]C[-1]:R[-1]C[-1])"
                 MyXl.Application.Cells.Item(C, 11).Font.Bold = True
 
                 PosizAutom = C
@@ -999,7 +999,7 @@ Partial Module Per_excel_mastri
         MyXl.Application.Cells.Item(C, 9).Value = Stringa
         MyXl.Application.Cells.Item(C, 9).Font.Bold = True
 
-        MyXl.Application.Cells.Item(C, 11).Value = Stringa
+        MyXl.Application.Cells.Item(C, 11).Value = "=SUM(R[-" & k & "]C[-1]:R[-1]C[-1])"
         MyXl.Application.Cells.Item(C, 11).Font.Bold = True
 
         rst.Close()
@@ -1283,7 +1283,7 @@ Partial Module Per_excel_mastri
             k = (C - Rete(i))
             Stringa = Stringa & "(R[-" & k & "]C)"
         Next i
-        For i = 1 To N_Conto
+        For i = 1 To N_Conto - 1
             If IsNt(Rete(i)) = False Then
                 k = (C - Rete(i))
                 Stringa = Stringa & "+(R[-" & k & "]C)"
@@ -1316,6 +1316,10 @@ Partial Module Per_excel_mastri
         Exit Sub
 
 ConvertiMouse:
+        If rst.State = ADODB.ObjectStateEnum.adStateClosed Then
+            If rrcd0.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd0.Close()
+            Exit Sub
+        End If
         Resume Next
 
     End Sub
