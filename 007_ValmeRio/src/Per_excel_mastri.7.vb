@@ -72,6 +72,7 @@ Partial Module Per_excel_mastri
             .CursorLocation = ADODB.CursorLocationEnum.adUseClient
             .Open(TblInput)
         End With
+        If rs.State = ADODB.ObjectStateEnum.adStateClosed Then Exit Sub
 
         Dim Periodo As String = ""
         Dim dal As String = ""
@@ -84,7 +85,7 @@ Partial Module Per_excel_mastri
         rrcd0.MoveFirst()
         numeroprogetto = rrcd0.Fields("number").Value
 
-        If Not IsNt(rrcd0.Fields("projectlocation").Value) Then
+        If Not IsNt(rrcd0.Fields("titolobreve").Value) Then
             MyXl.Application.Cells(1, 2).Value = "Project :"
             MyXl.Application.Cells(1, 3).Value = rrcd0.Fields("titolobreve").Value
         End If
@@ -258,10 +259,10 @@ Partial Module Per_excel_mastri
 
             rrcd5.Open("select * from partitadoppia where numerotransazione =" & rs.Fields(5).Value & " and idsede =" & rs.Fields("idsede").Value, cn, 1, 2)
 
-            ' The project column is written only when a matching transaction exists, so on rows
-            ' without a match the origin account and project land one column further left.
+            ' The project column is filled only when a matching transaction exists; on rows
+            ' without a match it is left empty.
+            xx2 = xx2 + 1
             If Not rrcd5.EOF Then
-                xx2 = xx2 + 1
                 MyXl.Application.Cells(Y, xx2).Value = CaricaValore("progetti", "titolobreve", "id", rrcd5.Fields("idprogettorendiconto").Value)
             End If
             rrcd5.Close()
