@@ -75,7 +75,7 @@ Partial Module Per_excel_mastri
 
         rs4 = New ADODB.Recordset
         ' From here on, any runtime error skips only the failing statement and execution
-        ' continues. A failed query or a missing field leaves gaps in the sheet instead of
+        ' continues. A failed lookup or a missing field leaves gaps in the sheet instead of
         ' raising. Errors before this line still reach the caller.
         On Error GoTo ErrGestione
 
@@ -86,6 +86,7 @@ Partial Module Per_excel_mastri
             .CursorLocation = ADODB.CursorLocationEnum.adUseClient
             .Open(TblInput)
         End With
+        If rs4.State = ADODB.ObjectStateEnum.adStateClosed Then Exit Sub
 
         BudgetItemPrec = ""
         AppoggioI = ""
@@ -200,8 +201,8 @@ Partial Module Per_excel_mastri
                     MyXl.Application.Cells(RigaExcel, 6).Font.Bold = True
                     MyXl.Application.Cells(RigaExcel, 9).Value = Stringa
                     MyXl.Application.Cells(RigaExcel, 9).Font.Bold = True
-                    MyXl.Application.Cells(RigaExcel, 11).Value = Stringa
-                    MyXl.Application.Cells(RigaExcel, 11).Font.Bold = True
+                    MyXl.Application.Cells(RigaExcel, 10).Value = Stringa
+                    MyXl.Application.Cells(RigaExcel, 10).Font.Bold = True
                     RigaInizio = RigaExcel
                     RigaExcel = RigaExcel + 2
                     For NumCampo = 1 To 11
@@ -293,11 +294,11 @@ Partial Module Per_excel_mastri
                 MyXl.Application.Cells(RigaExcel, ColonnaExcel).Value = rs4.Fields("NumerofatturaAcquisto").Value
                 ColonnaExcel = ColonnaExcel + 1
                 MyXl.Application.Cells(RigaExcel, ColonnaExcel).Value = rs4.Fields("DataFattura").Value
-                ' ColonnaExcel advances only when a row is found. If this lookup is empty, the
-                ' account text from the next lookup lands in this column instead of the one after.
+                ' ColonnaExcel advances whether or not a row is found, so the account text from
+                ' the next lookup always lands in the column after this one.
                 rrcd5.Open("select * from partitadoppia where numerotransazione =" & .Fields("N Trans").Value & " and idsede =" & .Fields("idsede").Value, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+                ColonnaExcel = ColonnaExcel + 1
                 If Not rrcd5.EOF Then
-                    ColonnaExcel = ColonnaExcel + 1
                     MyXl.Application.Cells(RigaExcel, ColonnaExcel).Value = CaricaValore("progetti", "titolobreve", "id", rrcd5.Fields("idprogettorendiconto").Value)
                 End If
                 ' rrcd5 is reused for both lookups and for every record. It must be closed before
@@ -327,8 +328,8 @@ Partial Module Per_excel_mastri
         MyXl.Application.Cells(RigaExcel, 6).Font.Bold = True
         MyXl.Application.Cells(RigaExcel, 9).Value = Stringa
         MyXl.Application.Cells(RigaExcel, 9).Font.Bold = True
-        MyXl.Application.Cells(RigaExcel, 11).Value = Stringa
-        MyXl.Application.Cells(RigaExcel, 11).Font.Bold = True
+        MyXl.Application.Cells(RigaExcel, 10).Value = Stringa
+        MyXl.Application.Cells(RigaExcel, 10).Font.Bold = True
         ' Leaves one blank row between the last subtotal and the grand total. The distances below
         ' are measured from this row.
         RigaExcel = RigaExcel + 2
@@ -354,8 +355,8 @@ Partial Module Per_excel_mastri
         MyXl.Application.Cells(RigaExcel, 6).Font.Bold = True
         MyXl.Application.Cells(RigaExcel, 9).Value = Stringa
         MyXl.Application.Cells(RigaExcel, 9).Font.Bold = True
-        MyXl.Application.Cells(RigaExcel, 11).Value = Stringa
-        MyXl.Application.Cells(RigaExcel, 11).Font.Bold = True
+        MyXl.Application.Cells(RigaExcel, 10).Value = Stringa
+        MyXl.Application.Cells(RigaExcel, 10).Font.Bold = True
         ' The grand total row gets its own fill, font colour and size across columns 1 to 11, so
         ' it stands apart from the subtotals.
         For Col = 1 To 11
@@ -533,6 +534,7 @@ Partial Module Per_excel_mastri
             .CursorLocation = ADODB.CursorLocationEnum.adUseClient
             .Open(TblInput)
         End With
+        If rs4.State = ADODB.ObjectStateEnum.adStateClosed Then Exit Sub
 
         ColonnaExcel = 0
         For NumCampo = 1 To 9
@@ -600,8 +602,8 @@ Partial Module Per_excel_mastri
                     MyXl.Application.Cells(RigaExcel, 6).Font.Bold = True
                     MyXl.Application.Cells(RigaExcel, 9).Value = Stringa
                     MyXl.Application.Cells(RigaExcel, 9).Font.Bold = True
-                    MyXl.Application.Cells(RigaExcel, 11).Value = Stringa
-                    MyXl.Application.Cells(RigaExcel, 11).Font.Bold = True
+                    MyXl.Application.Cells(RigaExcel, 10).Value = Stringa
+                    MyXl.Application.Cells(RigaExcel, 10).Font.Bold = True
                     RigaInizio = RigaExcel
                     RigaExcel = RigaExcel + 2
                     For NumCampo = 1 To 11
@@ -667,8 +669,8 @@ Partial Module Per_excel_mastri
                     MyXl.Application.Cells(RigaExcel, 6).Font.Bold = True
                     MyXl.Application.Cells(RigaExcel, 9).Value = Stringa
                     MyXl.Application.Cells(RigaExcel, 9).Font.Bold = True
-                    MyXl.Application.Cells(RigaExcel, 11).Value = Stringa
-                    MyXl.Application.Cells(RigaExcel, 11).Font.Bold = True
+                    MyXl.Application.Cells(RigaExcel, 10).Value = Stringa
+                    MyXl.Application.Cells(RigaExcel, 10).Font.Bold = True
                     RigaInizio = RigaExcel
                     RigaExcel = RigaExcel + 2
                     For NumCampo = 1 To 11
@@ -717,7 +719,7 @@ Partial Module Per_excel_mastri
                 Else
                     Stringa = "1"
                 End If
-                If IsNt(MyXl.Application.Cells(RigaExcel, ColonnaExcel - 4).Value) Then
+                If IsNt(MyXl.Application.Cells(RigaExcel, ColonnaExcel - 3).Value) Then
                     Stringa = "1"
                 End If
                 MyXl.Application.Cells(RigaExcel, ColonnaExcel).Value = Stringa
@@ -753,12 +755,15 @@ Partial Module Per_excel_mastri
         MyXl.Application.Cells(RigaExcel, 6).Font.Bold = True
         MyXl.Application.Cells(RigaExcel, 9).Value = Stringa
         MyXl.Application.Cells(RigaExcel, 9).Font.Bold = True
-        MyXl.Application.Cells(RigaExcel, 11).Value = Stringa
-        MyXl.Application.Cells(RigaExcel, 11).Font.Bold = True
+        MyXl.Application.Cells(RigaExcel, 10).Value = Stringa
+        MyXl.Application.Cells(RigaExcel, 10).Font.Bold = True
         rs4.Close()
-        ' Only the counter is reset. Slots beyond the new subtotals keep the row numbers from the
-        ' section above.
+        ' The counter and the slots are reset, so the grand total below picks up only the contact
+        ' subtotals.
         NumTotali = 0
+        For IndiceTot = 0 To 500
+            RigheTotali(IndiceTot) = 0
+        Next IndiceTot
 
         TblInput = "Select "
         TblInput = TblInput & " Conti.idprogetto,"
@@ -829,6 +834,7 @@ Partial Module Per_excel_mastri
         ' subtotal for the previous section.
         BudgetItemPrec = ""
         rs4.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+        If rs4.State = ADODB.ObjectStateEnum.adStateClosed Then Exit Sub
 
         Do While Not rs4.EOF
             With rs4
