@@ -292,6 +292,8 @@ Partial Module Per_excel_mastri
 L0:
         Exit Sub
 L1:
+        If (RcdArticoli10.State And ADODB.ObjectStateEnum.adStateOpen) <> 0 Then RcdArticoli10.Close()
+        If (rrcd0.State And ADODB.ObjectStateEnum.adStateOpen) <> 0 Then rrcd0.Close()
         Resume L0
 
     End Sub
