@@ -36,10 +36,14 @@ Partial Module Per_excel_mastri
         Next
         ReDim arrayString(NumeroLivelli)
         ReDim arrayGruppo(NumeroLivelli)
-        ReDim s(NumeroLivelli)
+        ReDim Preserve s(NumeroLivelli)
         arrayString(0) = Trim(Mid(idchiave, 1, s(1) - s(0) - 2))
-        For i = 1 To NumeroLivelli
-            arrayString(i) = Trim(Mid(idchiave, s(i), s(i + 1) - s(i) - 2))
+        For i = 1 To F
+            If i < F Then
+                arrayString(i) = Trim(Mid(idchiave, s(i), s(i + 1) - s(i) - 1))
+            Else
+                arrayString(i) = Trim(Mid(idchiave, s(i)))
+            End If
         Next
     End Sub
 End Module
