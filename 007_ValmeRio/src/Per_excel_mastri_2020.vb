@@ -111,7 +111,7 @@ Partial Module Per_excel_mastri
         rrcd0.MoveFirst()
         nomeprogetto = CStr(rrcd0.Fields("number").Value)
 
-        If Not IsNothing.IsNt(rrcd0.Fields("projectlocation").Value) Then
+        If Not IsNothing.IsNt(rrcd0.Fields("titolobreve").Value) Then
             GestisciExcel.MyXl.Application.Cells(1, 2).Value = "Project :"
             GestisciExcel.MyXl.Application.Cells(1, 3).Value = rrcd0.Fields("titolobreve").Value
         End If
@@ -523,8 +523,8 @@ Partial Module Per_excel_mastri
         sql = sql & vbCrLf & " Conti.ContoReport As [Budget Item],"
         ' Carry-forward rows are dated DataInizio and get transaction number 0, rate 0 and the
         ' description 'From previous period'.
-        sql = sql & DataInizio & " as [Data Mov],"
-        sql = sql & DataInizio & " as [Data Report],"
+        sql = sql & " " & StringaData(DataInizio) & " as [Data Mov],"
+        sql = sql & " " & StringaData(DataInizio) & " as [Data Report],"
         sql = sql & vbCrLf & " 0 as [N Trans],"
         sql = sql & vbCrLf & "  'From previous period' as Desription,"
         sql = sql & vbCrLf & "' ' as Ref_Nr,"
@@ -567,6 +567,8 @@ Partial Module Per_excel_mastri
             sql = sql & vbCrLf & " " & NomeContabilità & ".DataReport" & " < " & StringaData(DataInizio)
             sql = sql & vbCrLf & " )"
             sql = sql & vbCrLf & " )"
+            sql = sql & vbCrLf & " And Not ( " & NomeContabilità & ".datatransazione between " & StringaData(DataInizio) & " and " & StringaData(DataFine)
+            sql = sql & vbCrLf & " Or " & NomeContabilità & ".DataReport between " & StringaData(DataInizio) & " and " & StringaData(DataFine) & " )"
 
         End If
         sql = sql & vbCrLf & " And"
@@ -986,13 +988,13 @@ Partial Module Per_excel_mastri
         TblInput = TblInput & " left join contatti on contatti.idcontatto =  " & NomeContabilità & ".idcontatto"
         TblInput = TblInput & " INNER JOIN valute "
         TblInput = TblInput & " ON valute.Id= " & NomeContabilità & ".IDValuta"
-        TblInput = TblInput & " WHERE"
+        TblInput = TblInput & " WHERE 1=1 "
 
         If Not IsNothing.IsNt(DataInizio) And Not IsNothing.IsNt(DataFine) Then
 
             'vado a prendere i movimenti che hanno movimento o report compreso fra DataInizio e data Fine
             'Per prendere anche quelle commesse che erano cominciate prima della Data di inizio, dovrò fare un'istruzione a parte sotto
-            TblInput = TblInput & "  ("
+            TblInput = TblInput & " And  ("
             TblInput = TblInput & " ("
             TblInput = TblInput & " " & NomeContabilità & ".datatransazione" & " between "
             DataComodo = DataInizio
@@ -1053,8 +1055,8 @@ Partial Module Per_excel_mastri
         TblInput = TblInput & " Conti.idprogetto,"
         TblInput = TblInput & " Contatti.Nomesocietà As Conto,"
         TblInput = TblInput & " Conti.ContoReport As [Budget Item],"
-        TblInput = TblInput & DataInizio & " as [Data Mov],"
-        TblInput = TblInput & DataInizio & " as [Data Report],"
+        TblInput = TblInput & " " & StringaData(DataInizio) & " as [Data Mov],"
+        TblInput = TblInput & " " & StringaData(DataInizio) & " as [Data Report],"
         TblInput = TblInput & " 0 as [N Trans],"
         TblInput = TblInput & "  'From previous period' as Desription,"
         TblInput = TblInput & "' ' as Ref_Nr,"
@@ -1076,11 +1078,11 @@ Partial Module Per_excel_mastri
         TblInput = TblInput & " left join contatti on contatti.idcontatto =  " & NomeContabilità & ".idcontatto"
         TblInput = TblInput & " INNER JOIN valute "
         TblInput = TblInput & " ON valute.Id= " & NomeContabilità & ".IDValuta"
-        TblInput = TblInput & " WHERE  "
+        TblInput = TblInput & " WHERE 1=1 "
 
         If Not IsNothing.IsNt(DataInizio) And Not IsNothing.IsNt(DataFine) Then
 
-            TblInput = TblInput & "  ("
+            TblInput = TblInput & " And  ("
             TblInput = TblInput & " ("
             TblInput = TblInput & " " & NomeContabilità & ".datatransazione" & " < " & StringaData(DataInizio)
             TblInput = TblInput & " )"
@@ -1092,6 +1094,8 @@ Partial Module Per_excel_mastri
             TblInput = TblInput & " )"
 
             TblInput = TblInput & " )"
+            TblInput = TblInput & " And Not ( " & NomeContabilità & ".datatransazione between " & StringaData(DataInizio) & " and " & StringaData(DataFine)
+            TblInput = TblInput & " Or " & NomeContabilità & ".DataReport between " & StringaData(DataInizio) & " and " & StringaData(DataFine) & " )"
 
         End If
         TblInput = TblInput & " And"
@@ -1272,6 +1276,7 @@ Partial Module Per_excel_mastri
             Adorc33.MoveNext()
         End While
 
+        If Not IsNothing.IsNt(appoggio_descr) Then
         PerIlTotale = riga - Col_tot_costo
         Stringa = "=SUM(R[-" & PerIlTotale & "]C:R[-1]C)"
         riga = riga + 1
@@ -1284,6 +1289,7 @@ Partial Module Per_excel_mastri
         GestisciExcel.MyXl.Application.Cells(riga, 9).Font.Bold = True
         GestisciExcel.MyXl.Application.Cells(riga, 10).Value = Stringa
         GestisciExcel.MyXl.Application.Cells(riga, 10).Font.Bold = True
+        End If
         ' Two rows below the last subtotal, then the grand total over all the rows stored in
         ' Cella.
         riga = riga + 2
@@ -1329,12 +1335,13 @@ Partial Module Per_excel_mastri
 
         Exit Sub
 
-' Both labels share one handler. It shows the error text and resumes at the statement after the
-' one that failed, so the export goes on with whatever state the failure left. Errors before the
-' first On Error are not caught here.
+' Both labels share one handler. It shows the error text and, unless no recordset is open, resumes
+' at the statement after the one that failed, so the export goes on with whatever state the
+' failure left. Errors before the first On Error are not caught here.
 ErroreApertura:
 clvv:
         MsgBox(Err.Description)
+        If Adorc33.State = ADODB.ObjectStateEnum.adStateClosed And rrcd0.State = ADODB.ObjectStateEnum.adStateClosed Then Exit Sub
         Resume Next
     End Sub
 End Module
