@@ -178,7 +178,7 @@ Partial Module Per_excel
         End If
         ' Only the header of the amount column (Importo) is written, in row 1.
         For N = 7 To rrcd1.Fields.Count - 1
-            MyXl.Application.Cells(1, N).Value = rrcd1.Fields(N).Name
+            MyXl.Application.Cells(1, N - 4).Value = rrcd1.Fields(N).Name
         Next
         Do Until rrcd1.EOF = True
             With rrcd1
@@ -281,7 +281,7 @@ Partial Module Per_excel
                 End If
                 ' The subgroup total uses the same column C range logic as the group total. The
                 ' next subgroup's range starts on the row after this total.
-                If Not MemoryConto = rrcd1.Fields("sottogruppi").Value And Not IsNt(MemoryConto) Then
+                If Not MemoryConto = rrcd1.Fields("sottogruppi").Value Then
                     i = i + 1
                     If Not IsNt(MemoryConto) Then
                         Stringa = "=sum(C" & Memorynewrowconto & ":C" & i & ")"
@@ -319,6 +319,40 @@ Partial Module Per_excel
             End With
             rrcd1.MoveNext()
         Loop
+        ' After the final record the open subgroup, group and Natura blocks are closed in turn.
+        i = i + 1
+        If Not IsNt(MemoryConto) Then
+            i = i + 1
+            Stringa = "=sum(C" & Memorynewrowconto & ":C" & i & ")"
+            MyXl.Application.Cells(i, 4).Value = Stringa
+            MyXl.Application.Cells(i, 2).Value = "Totale  " & MemoryConto
+            MyXl.Application.Cells(i, 2).Font.Bold = True
+        End If
+        If Not IsNt(memoryMastro) Then
+            i = i + 1
+            Stringa = "=sum(C" & memorynewrowMacro & ":C" & i & ")"
+            MyXl.Application.Cells(i, 4).Value = Stringa
+            MyXl.Application.Cells(i, 2).Value = "Totale  " & memoryMastro
+            MyXl.Application.Cells(i, 2).Font.Bold = True
+        End If
+        If Not IsNt(ValueStringa) Then
+            i = i + 1
+            Stringa = "=sum(C" & Memorynewrowmastro & ":C" & i & ")"
+            MyXl.Application.Cells(i, 5).Value = Stringa
+            MyXl.Application.Cells(i, 2).Value = "Totale  " & ValueStringa
+            MyXl.Application.Cells(i, 2).Font.Bold = True
+            MyXl.Application.Cells(i, 5).Font.Bold = True
+            If ValueStringa = "Patrimonio Passivo" Then
+                Stringa = "=E" & MemoryRowMacro & "-E" & i
+                MyXl.Application.Cells(i + 1, 5).Value = Stringa
+                MyXl.Application.Cells(i + 1, 2).Value = "Utile (Perdita) Esercizio  "
+            End If
+            If ValueStringa = "Proventi" Then
+                Stringa = "=E" & MemoryRowNatura & "-E" & i
+                MyXl.Application.Cells(i + 1, 5).Value = Stringa
+                MyXl.Application.Cells(i + 1, 2).Value = "Utile (Perdita) Esercizio  "
+            End If
+        End If
 2:
         Close_rrcd()
         MyXl.Application.Visible = False
