@@ -73,6 +73,11 @@ Partial Friend Class PercipientiCorrezione_14
         Dim ControlloSuccessivo As Boolean
         Errore_Dati = False
         ' Only a wrong date blocks the save; the project validity check below just warns.
+        If Not IsDate(DataPercipienti.Text) Or Not IsDate(DataReport.Text) Then
+            MsgBox(S_WrongDate, MsgBoxStyle.Critical)
+            DataPercipienti.Focus()
+            Exit Sub
+        End If
         VistaOrdinamento = Not ControllaDate(CDate(DataPercipienti.Text), CDate(DataReport.Text), C_ProgettoRendiconto, Sede_Passaggio)
         If VistaOrdinamento = True Then
             MsgBox(S_WrongDate, MsgBoxStyle.Critical)
@@ -137,7 +142,7 @@ Partial Friend Class PercipientiCorrezione_14
             rrcd30.MoveLast()
             ' The value 10000001 is never copied into C_ProgettoRendiconto; the project already
             ' held is kept instead. With several detail accounts, the highest project id wins.
-            If Not IsNothing.IsNt(rrcd30.Fields("Progettorendiconto").Value) And Not rrcd30.Fields("Progettorendiconto").Value = 10000001 Then
+            If Not IsNothing.IsNt(rrcd30.Fields("Progettorendiconto").Value) AndAlso Not rrcd30.Fields("Progettorendiconto").Value = 10000001 Then
                 C_ProgettoRendiconto = rrcd30.Fields("Progettorendiconto").Value
             End If
         End If
