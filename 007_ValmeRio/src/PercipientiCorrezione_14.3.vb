@@ -97,7 +97,7 @@ Partial Friend Class PercipientiCorrezione_14
         sql = sql & vbCrLf & " Percipientidettaglio AS T "
         sql = sql & vbCrLf & " where T.idPercipienti=" & Id_percipienti
         rrcd1.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
-        If rrcd1.EOF = False Then
+        If rrcd1.EOF = False AndAlso IsNt(rrcd1.Fields("TotaleImponibile").Value) = False Then
             TotaleImponibile.Text = FormatNumber(rrcd1.Fields("TotaleImponibile").Value, 2)
         Else
             TotaleImponibile.Text = "0,00"
@@ -385,10 +385,10 @@ Partial Friend Class PercipientiCorrezione_14
             rrcd1.Open(TblInput, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
             With rrcd1
                 ' If no stored row has this idautonumber, a new row is added, and its
-                ' IdPercipienti is copied from the value held in the workstation table.
+                ' IdPercipienti is set to the current payee.
                 If rrcd1.EOF Then
                     rrcd1.AddNew()
-                    rrcd1.Fields("IdPercipienti").Value = rrcd0.Fields("IdPercipienti").Value
+                    rrcd1.Fields("IdPercipienti").Value = Id_percipienti
                 End If
 
                 ' Only the account and the two amounts are written back. Transaction number and
