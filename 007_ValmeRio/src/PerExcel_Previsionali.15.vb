@@ -572,14 +572,13 @@ LeggiQ:
 
                 Stringa = DateDiff(DateInterval.Month, dAtt.Fields("DataInizio").Value, dAtt.Fields("DataFine").Value) + 1
                 MeseInizio = Month(dAtt.Fields("DataInizio").Value)
-                MeseFine = Month(dAtt.Fields("DataFine").Value)
+                MeseFine = If(Year(dAtt.Fields("DataFine").Value) > AnnoPrev, 12, Month(dAtt.Fields("DataFine").Value))
 
                 RigaQuidep = 5 + 2 * MeseInizio
 
                 ' One cell is written per month from MeseInizio to MeseFine, two columns apart,
-                ' each in the forecast column of its own month (January in column 8, H). Both
-                ' values are calendar months, so a period whose end month comes before its start
-                ' month writes no cells.
+                ' each in the forecast column of its own month (January in column 8, H). A period
+                ' ending after AnnoPrev runs to December.
                 For counterMese = MeseInizio To MeseFine
                     RigaQuidep = RigaQuidep + 1
 
