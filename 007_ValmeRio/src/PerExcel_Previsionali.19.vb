@@ -71,7 +71,8 @@ Partial Module PerExcel_Previsionali
             FocusSheet(NomeSheet)
 
             ' Excel sheet names can be at most 31 characters long, so the name is cut to fit.
-            MyXl.ActiveSheet.NAME = Mid(Stringa, 1, 31)
+            Stringa = Mid(Stringa, 1, 31)
+            MyXl.ActiveSheet.NAME = Stringa
             FocusSheet(Stringa)
 
             FocusSheet("PrevisionaleRiepProgettiCash")
@@ -116,7 +117,8 @@ Partial Module PerExcel_Previsionali
             On Error Resume Next
             FocusSheet(NomeSheet)
 
-            MyXl.ActiveSheet.NAME = Mid(Stringa, 1, 31)
+            Stringa = Mid(Stringa, 1, 31)
+            MyXl.ActiveSheet.NAME = Stringa
             FocusSheet(Stringa)
 
             FocusSheet("PrevisionaleRiepProgetti")
@@ -298,13 +300,13 @@ Partial Module PerExcel_Previsionali
             MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[-7]C:R[-2]C)-R[-1]C"
             NRigaP = NRigaP + 2
         Next
-        ' The year-total opening refers to row 8, not row 9 as the months do.
+        ' The AF/AG pair opens with December's closing in row 9, as the months do.
         Stringa = Lettera(NRigaP + 2) & "2"
         MyXl.Application.Range(Stringa).Select()
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=R[6]C[-2]"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=R[7]C[-2]"
         Stringa = Lettera(NRigaP + 3) & "2"
         MyXl.Application.Range(Stringa).Select()
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=R[6]C[-2]"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=R[7]C[-2]"
         MyXl.Application.Cells.Item(3, NRigaP + 2).Value = F_PrevisioneIntroitiSede(0, AnnoPrev, F_sede, False, True)
         MyXl.Application.Cells.Item(3, NRigaP + 3).Value = 0
         MyXl.Application.Cells.Item(4, NRigaP + 2).Value = F_PrevisioneTrasferimentiSede(0, AnnoPrev, F_sede, False, True)
@@ -325,7 +327,7 @@ Partial Module PerExcel_Previsionali
         MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[-7]C:R[-2]C)-R[-1]C"
 
 L0:
-        On Error GoTo L0
+        On Error GoTo L1
         ' If the project query returns nothing, the sub ends here. The cash-flow block above stays
         ' filled, but the project section, the recoveries and the row 8 totals are not written.
         dAtt.Open(StringaRiepOngProgettiSede(SiNo), cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
@@ -522,8 +524,8 @@ L0:
         ssq = ssq + " ProgettiDettaglioRecuperi.Euro"
         ssq = ssq + " FROM  "
         ssq = ssq + " ProgettiDettaglioRecuperi  "
-        ' Recoveries are picked by the year of their start date alone.
-        ssq = ssq + " where year(DataInizio) = " & AnnoPrev
+        ' Recoveries are picked by office and by the year of their start date.
+        ssq = ssq + " where year(DataInizio) = " & AnnoPrev & " and ProgettiDettaglioRecuperi.IdSede = " & F_sede
         ssq = ssq + " order by"
         ssq = ssq + " ProgettiDettaglioRecuperi.IdProgetto,"
         ssq = ssq + " idcontoprogetto, "
@@ -559,12 +561,11 @@ L0:
                 Stringa = DateDiff(DateInterval.Month, rsD1, rsD2) + 1
                 M1 = Month(rsD1)
                 M2 = Month(rsD2)
+                If Year(rsD2) > Year(rsD1) Then M2 = 12
                 ' RigaAgg is a column index. It starts two columns before M1's pair and moves by two
                 ' each month, so the amounts land in the Prev column of their own month.
                 RigaAgg = 5 + 2 * M1
-                ' If the end month has a lower number than the start month, for example November
-                ' to February of the next year, this loop does not run and the row shows only the
-                ' project name.
+                ' A recovery that ends in a later year is shown up to December on this sheet.
                 For QuantiSpesi = M1 To M2
                     RigaAgg = RigaAgg + 1
                     ' Amounts in currencies with IdValuta above 1001 are divided by the
@@ -608,7 +609,7 @@ L0:
         MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[7]C:R[" + CStr(NRigaP - 8) + "]C)"
         xlSheet.Range("L8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[7]C:R[" + CStr(NRigaP - 9) + "]C)"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[7]C:R[" + CStr(NRigaP - 8) + "]C)"
         xlSheet.Range("M8").Select()
         MyXl.Application.Selection.FormulaR1C1 = "="
         MyXl.Application.ActiveCell.FormulaR1C1 = "=SUM(R[7]C:R[" + CStr(NRigaP - 8) + "]C)"
