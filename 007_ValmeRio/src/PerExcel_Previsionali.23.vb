@@ -18,7 +18,7 @@ Partial Module PerExcel_Previsionali
         On Error Resume Next
 
         ' Only this handler stays active. L1 resumes at the next statement, so any Excel or lookup
-        ' call that fails up to L0 just leaves its cell unwritten and the export carries on.
+        ' call that fails just leaves its cell unwritten and the export carries on.
         On Error GoTo L1
 
         If SiNo = True Then
@@ -265,12 +265,12 @@ Partial Module PerExcel_Previsionali
         Stringa = Lettera(T + 2) & "2"
         MyXl.Application.Range(Stringa).Select()
 
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=R[6]C[-2]"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=R[7]C[-2]"
 
         Stringa = Lettera(T + 3) & "2"
         MyXl.Application.Range(Stringa).Select()
 
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=R[6]C[-2]"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=R[7]C[-2]"
 
         MyXl.Application.Cells(3, T + 2).Value = F_PrevIntroitiLoco(0, AnnoPrev, Id_Progetto, False, True)
 
@@ -312,9 +312,8 @@ L0:
         MyXl.Application.Cells(1, 6).Value = "Previsionale loco "
         MyXl.Application.Cells(1, 6).Font.Size = 20
 
-        ' From here an error jumps back to L0, which rewrites the title cells and opens dAtt
-        ' again.
-        On Error GoTo L0
+        ' From here an error also resumes at the next statement through L1.
+        On Error GoTo L1
 
         dAtt.Open(StringaRiepOngProgetto(SiNo), cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
@@ -618,9 +617,9 @@ L0:
         ssq = ssq & " ProgettiDettaglioRecuperi.Euro"
         ssq = ssq & " FROM  "
         ssq = ssq & " ProgettiDettaglioRecuperi  "
-        ' Filtered only by start year, not by Id_Progetto, so every project's recoveries starting
-        ' in AnnoPrev are listed, each under its own short title.
-        ssq = ssq & " where year(DataInizio) = " & AnnoPrev
+        ' Filtered by start year and Id_Progetto, so only this project's recoveries starting
+        ' in AnnoPrev are listed, under its short title.
+        ssq = ssq & " where year(DataInizio) = " & AnnoPrev & " and IdProgetto = " & Id_Progetto
 
         ssq = ssq & " order by"
 
@@ -667,8 +666,8 @@ L0:
                 ' (January in H), skipping the actual columns. A March–May entry fills L, N and P.
                 i = 5 + 2 * mse
 
-                ' If the end month number is lower than the start month number, for example an
-                ' entry crossing into the next year, no cells are written for this row.
+                ' An entry crossing into the next year is written through December.
+                If Year(CDate(dAtt.Fields("DataFine").Value)) > AnnoPrev Then fine = 12
                 For t1 = mse To fine
 
                     i = i + 1
