@@ -248,11 +248,11 @@ Partial Module PerExcel_Previsionali
         'stimo seconda parte tabella
         Stringa = Lettera(i + 2) & "2"
         MyXl.Application.Range(Stringa).Select()
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=R[6]C[-2]"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=R[7]C[-2]"
 
         Stringa = Lettera(i + 3) & "2"
         MyXl.Application.Range(Stringa).Select()
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=R[6]C[-2]"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=R[7]C[-2]"
 
         MyXl.Application.Cells(3, i + 2).Value = F_PrevIntroitiLoco(0, AnnoPrev, Id_Progetto, False, True)
         MyXl.Application.Cells(3, i + 3).Value = 0
@@ -282,7 +282,7 @@ prolog:
 
         'RIEMPIMENTO
 
-        On Error GoTo prolog
+        On Error GoTo errEsp
 
 
         'Attivo il recordset server
@@ -531,9 +531,9 @@ prolog:
         ssq = ssq & " FROM  "
         ssq = ssq & " ProgettiDettaglioRecuperi  "
 
-        ' Rows are chosen only by the year of DataInizio and are ordered by project, project
+        ' Rows are chosen by the year of DataInizio and the project, and are ordered by project
         ' account and start date. The project title is looked up for each row further down.
-        ssq = ssq & " where year(DataInizio) = " & AnnoPrev
+        ssq = ssq & " where year(DataInizio) = " & AnnoPrev & " and IdProgetto = " & Id_Progetto
 
         ssq = ssq & " order by"
         ssq = ssq & " ProgettiDettaglioRecuperi.IdProgetto,"
@@ -567,7 +567,7 @@ prolog:
                 ' further here.
                 ApriDbSede.Stringa = DateDiff(DateInterval.Month, CDate(dAtt.Fields("DataInizio").Value), CDate(dAtt.Fields("DataFine").Value)) + 1
                 MeseDal = Month(dAtt.Fields("DataInizio").Value)
-                MeseAl = Month(dAtt.Fields("DataFine").Value)
+                MeseAl = If(Year(dAtt.Fields("DataFine").Value) > AnnoPrev, 12, Month(dAtt.Fields("DataFine").Value))
 
                 i = 5 + 2 * MeseDal
 
