@@ -22,9 +22,8 @@ Partial Module PerExcel_Previsionali
         On Error Resume Next
 
 
-        ' This replaces the Resume Next above. Until the handler is switched at L0, any error
-        ' jumps to L1, which resumes at the statement after the failing one, so a failed cell
-        ' write does not stop the export.
+        ' This replaces the Resume Next above. Any error jumps to L1, which resumes at the
+        ' statement after the failing one, so a failed cell write does not stop the export.
         On Error GoTo L1
 
         Dim Differenza As Double
@@ -250,14 +249,14 @@ Partial Module PerExcel_Previsionali
             colonna = colonna + 2
         Next Mese
 
-        ' Seen from row 2, R[6]C[-2] addresses row 8 of the month-12 pair, not row 9 as in the
-        ' monthly openings.
+        ' Seen from row 2, R[7]C[-2] addresses row 9 of the month-12 pair, as in the monthly
+        ' openings.
         ApriDbSede.Stringa = Lettera(colonna + 2) & "2"
         MyXl.Application.Range(ApriDbSede.Stringa).Select()
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=R[6]C[-2]"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=R[7]C[-2]"
         ApriDbSede.Stringa = Lettera(colonna + 3) & "2"
         MyXl.Application.Range(ApriDbSede.Stringa).Select()
-        MyXl.Application.ActiveCell.FormulaR1C1 = "=R[6]C[-2]"
+        MyXl.Application.ActiveCell.FormulaR1C1 = "=R[7]C[-2]"
 
 
         MyXl.Application.Cells(3, colonna + 2).Value = F_PrevIntroitiLoco(0, AnnoPrev, Id_Progetto, False, True)
@@ -291,7 +290,7 @@ L0:
         MyXl.Application.Cells(1, 6).Value = "Previsionale loco "
 
         MyXl.Application.Cells(1, 6).Font.Size = 20
-        On Error GoTo L0
+        On Error GoTo L1
 
         ' With an empty result the export ends here. The overhead recovery rows, the row-8 totals
         ' and the final formatting of rows 2 to 12 are then not written.
@@ -528,7 +527,7 @@ L0:
         sSQ = sSQ & " ProgettiDettaglioRecuperi.Euro"
         sSQ = sSQ & " FROM  "
         sSQ = sSQ & " ProgettiDettaglioRecuperi  "
-        sSQ = sSQ & " where year(DataInizio) = " & AnnoPrev
+        sSQ = sSQ & " where year(DataInizio) = " & AnnoPrev & " and IdProgetto = " & Id_Progetto
         sSQ = sSQ & " order by"
         sSQ = sSQ & " ProgettiDettaglioRecuperi.IdProgetto,"
         sSQ = sSQ & " idcontoprogetto, "
@@ -558,12 +557,10 @@ L0:
                 'mese totali
                 ApriDbSede.Stringa = DateDiff(DateInterval.Month, CDate(dAtt.Fields("DataInizio").Value), CDate(dAtt.Fields("DataFine").Value)) + 1
 
-                ' Both values are month numbers within their own year. If DataFine falls in a
-                ' later year with an earlier month, the loop does not run and the row gets only
-                ' its title.
+                ' Both values are month numbers; a DataFine in a later year runs to December.
                 Dim MeseIni, MeseFine As Integer
                 MeseIni = Month(CDate(dAtt.Fields("DataInizio").Value))
-                MeseFine = Month(CDate(dAtt.Fields("DataFine").Value))
+                MeseFine = If(Year(CDate(dAtt.Fields("DataFine").Value)) > AnnoPrev, 12, Month(CDate(dAtt.Fields("DataFine").Value)))
                 Colonna = 5 + 2 * MeseIni
                 ' Stepping by two keeps the values in the forecast columns of the monthly pairs,
                 ' each in its own month's pair (January in column 8, H).
