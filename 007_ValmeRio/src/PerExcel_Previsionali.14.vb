@@ -530,11 +530,10 @@ Partial Module PerExcel_Previsionali
                 Stringa = DateDiff(DateInterval.Month, dAtt.Fields("DataInizio").Value, dAtt.Fields("DataFine").Value) + 1
 
                 MeseInizio = Month(dAtt.Fields("DataInizio").Value)
-                MeseFine = Month(dAtt.Fields("DataFine").Value)
+                MeseFine = If(Year(dAtt.Fields("DataFine").Value) > AnnoPrev, 12, Month(dAtt.Fields("DataFine").Value))
                 i = 5 + 2 * MeseInizio
-                ' One value per month from MeseInizio to MeseFine. If DataFine falls in a later
-                ' year with an earlier month number, MeseFine < MeseInizio and nothing is written
-                ' for that row.
+                ' One value per month from MeseInizio to MeseFine; a DataFine after AnnoPrev runs
+                ' to December.
                 For qt = MeseInizio To MeseFine
 
                     ' i starts two columns per month before MeseInizio's pair and advances twice per
