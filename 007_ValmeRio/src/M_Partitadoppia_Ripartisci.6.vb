@@ -30,10 +30,16 @@ Errori_Apertura:
                 End If
                 On Error Resume Next
                 MsgBox("File locked ???")
+                CloseExcel()
                 xlBook = Nothing
                 MyXl = Nothing
                 Exit Sub
             Case 361
+            Case Else
+                MsgBox(Err.Description)
+                On Error Resume Next
+                CloseExcel()
+                Exit Sub
         End Select
 Trasferimento:
         Dim j As Short
