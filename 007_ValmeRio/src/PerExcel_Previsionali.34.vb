@@ -172,8 +172,8 @@ L1:
         For t = 8 To 10000
 
 
-            ' A row is skipped when column A or B is empty or a single space. The count is
-            ' cumulative, not consecutive, so gaps anywhere in the sheet add up.
+            ' A row is skipped when column A or B is empty or a single space. A good row resets
+            ' the count, so only consecutive gaps add up.
             If MyXl.Application.Cells(t, 1).Value = " " Or IsNothing.IsNt(MyXl.Application.Cells(t, 1).Value) Then
                 Righe_saltate = Righe_saltate + 1
             ElseIf MyXl.Application.Cells(t, 2).Value = " " Or IsNothing.IsNt(MyXl.Application.Cells(t, 2).Value) Then
@@ -254,10 +254,10 @@ L1:
                 MyXl.Application.Cells(t, 1).Select()
                 ApriDbSede.Stringa = rrcd1.Fields("sede").Value
                 Cn_rcd1Update(rrcd1)
+                Righe_saltate = 0
             End If
 
-            ' The loop stops once 51 rows have been skipped in total. With 51 blank rows scattered
-            ' among the data, later rows are never read.
+            ' The loop stops once 51 rows in a row have been skipped.
             If Righe_saltate > 50 Then
                 Exit For
             End If

@@ -10,8 +10,8 @@ Partial Module PerExcel_Previsionali
     Public Sub Importa_Transfers(ByRef txtFile As String, ByRef C_Progetto As Double, ByRef verofalso As Boolean)
 
 
-        ' Righe_saltate counts every skipped row in the sheet, not only consecutive ones. Reading
-        ' stops once 51 rows have been skipped, even if data rows follow.
+        ' Righe_saltate counts the skipped rows since the last imported one. Reading stops once
+        ' 51 rows in a row have been skipped.
         Righe_saltate = 0
         verofalso = True
         On Error GoTo L3
@@ -148,6 +148,7 @@ L1:
             End If
 
             On Error GoTo L3
+            Righe_saltate = 0
             rrcd1.AddNew()
             MyXl.Application.Cells(r, 1).Select()
 
