@@ -14,7 +14,7 @@ Partial Friend Class PercipientiInserimento_14
             End If
 
             'Trap Data Error
-            If ControllaDate((Me.DataPercipienti.Text), (Me.DataReport.Text), C_ProgettoRendiconto, Id_SedeGlobale) = False Then
+            If Not IsDate(Me.DataPercipienti.Text) OrElse Not IsDate(Me.DataReport.Text) OrElse ControllaDate((Me.DataPercipienti.Text), (Me.DataReport.Text), C_ProgettoRendiconto, Id_SedeGlobale) = False Then
                 MsgBox(S_WrongDate, MsgBoxStyle.Critical)
                 Me.DataPercipienti.Focus()
                 Exit Sub
