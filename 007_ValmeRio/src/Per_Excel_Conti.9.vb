@@ -152,8 +152,8 @@ Partial Module Per_Excel_Conti
 
                     Else
                         memoria_SConto = rrcd1.Fields("nomesocietà").Value
-                        ' First company seen; its subtotal range starts at row 10.
-                        RigaInizioSConto = 10
+                        ' First company seen; its subtotal range starts on the next row.
+                        RigaInizioSConto = Riga + 1
                     End If
                 End If
 
