@@ -111,7 +111,7 @@ Partial Module Per_Excel_Conti
                             ' FACCIO LA STAMPA DEL TOTALE SOTTO CONTO
                             '*************************************
 
-                            If RigaInizioSConto < Riga Then
+                            If RigaInizioSConto <= Riga Then
                                 Riga = Riga + 1 '*****se ho stampato almeno un dettaglio del conto va a capo ...
                                 For i = 1 To 16
                                     MyXl.Application.Cells(Riga, i).Select() 'seleziono x ogni colonna
