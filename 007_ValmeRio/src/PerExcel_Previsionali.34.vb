@@ -105,14 +105,21 @@ L0:
                     On Error Resume Next
 
                     xlBook = MyXl.Workbooks.Open(txtFile)
+                    On Error GoTo L0
                     Resume
 
                 End If
 
                 On Error Resume Next
                 MsgBox("File locked ???")
+                CloseExcel()
                 xlBook = Nothing 'torno a liberare l'excell 
                 MyXl = Nothing 'torno a liberare l'excell 
+                Exit Sub
+            Case Else
+                MsgBox(Err.Description)
+                On Error Resume Next
+                CloseExcel()
                 Exit Sub
         End Select
 L1:
@@ -165,8 +172,8 @@ L1:
         For t = 8 To 10000
 
 
-            ' A row is skipped when column A or B is empty or a single space. The count is
-            ' cumulative, not consecutive, so gaps anywhere in the sheet add up.
+            ' A row is skipped when column A or B is empty or a single space. A good row resets
+            ' the count, so only consecutive gaps add up.
             If MyXl.Application.Cells(t, 1).Value = " " Or IsNothing.IsNt(MyXl.Application.Cells(t, 1).Value) Then
                 Righe_saltate = Righe_saltate + 1
             ElseIf MyXl.Application.Cells(t, 2).Value = " " Or IsNothing.IsNt(MyXl.Application.Cells(t, 2).Value) Then
@@ -247,10 +254,10 @@ L1:
                 MyXl.Application.Cells(t, 1).Select()
                 ApriDbSede.Stringa = rrcd1.Fields("sede").Value
                 Cn_rcd1Update(rrcd1)
+                Righe_saltate = 0
             End If
 
-            ' The loop stops once 51 rows have been skipped in total. With 51 blank rows scattered
-            ' among the data, later rows are never read.
+            ' The loop stops once 51 rows in a row have been skipped.
             If Righe_saltate > 50 Then
                 Exit For
             End If
@@ -261,6 +268,7 @@ L1:
         rrcd1.Close()
 
 L2:
+        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd1.Close()
         MyXl.Application.Visible = False
         CloseExcel()
         On Error Resume Next

@@ -111,7 +111,7 @@ Partial Module Per_Excel_Conti
                             ' FACCIO LA STAMPA DEL TOTALE SOTTO CONTO
                             '*************************************
 
-                            If RigaInizioSConto < Riga Then
+                            If RigaInizioSConto <= Riga Then
                                 Riga = Riga + 1 '*****se ho stampato almeno un dettaglio del conto va a capo ...
                                 For i = 1 To 16
                                     MyXl.Application.Cells(Riga, i).Select() 'seleziono x ogni colonna
@@ -152,8 +152,8 @@ Partial Module Per_Excel_Conti
 
                     Else
                         memoria_SConto = rrcd1.Fields("nomesocietà").Value
-                        ' First company seen; its subtotal range starts at row 10.
-                        RigaInizioSConto = 10
+                        ' First company seen; its subtotal range starts on the next row.
+                        RigaInizioSConto = Riga + 1
                     End If
                 End If
 
