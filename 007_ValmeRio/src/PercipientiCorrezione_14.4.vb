@@ -5,7 +5,7 @@ Partial Friend Class PercipientiCorrezione_14
 
     Private Sub SalvataggioIrpefTemp()
         If IsNothing.IsNt(Id_percipienti) Then Exit Sub
-        On Error Resume Next
+        On Error GoTo ErrorHandler
         If IsNothing.IsNt(ImpIrpef.Text) Then
             ' With no tax amount entered, only this payee's lines whose debit plus credit is zero
             ' are removed.
@@ -40,13 +40,22 @@ Partial Friend Class PercipientiCorrezione_14
                 .Close()
             End With
         End If
-        rrcd0.Close()
+        If rrcd0.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd0.Close()
         ' Drops this payee's lines that net to zero, so a zero amount leaves no tax line.
         EseguiSqlComm("delete from Percipientiirpef where idPercipienti = " & Id_percipienti & " And importodare+importoavere =0")
+        Exit Sub
+ErrorHandler:
+        Dim ErrNumIrpef As Integer = Err.Number
+        Dim ErrDescIrpef As String = Err.Description
+        If rrcd0.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            If rrcd0.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd0.CancelUpdate()
+            rrcd0.Close()
+        End If
+        Err.Raise(ErrNumIrpef, , ErrDescIrpef)
     End Sub
 
     Private Sub Salvataggio_dettaglio()
-        On Error Resume Next
+        On Error GoTo ErrorHandler
         If IsNothing.IsNt(Eurodepositi.Text) Then Exit Sub
         If IsNothing.IsNt(Cd_conto) Then DCBItem.Focus() : Exit Sub
         If IsNothing.IsNt(C_spese) Then DCBItem.Focus() : Exit Sub
@@ -64,7 +73,7 @@ Partial Friend Class PercipientiCorrezione_14
             rrcd1.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             rrcd1.AddNew()
         End If
-        If IsNothing.IsNt(Id_percipienti) Then MsgBox(S_WrongExp)
+        If IsNothing.IsNt(Id_percipienti) Then MsgBox(S_WrongExp) : GoTo ErrorHandler
         rrcd1.Fields("IdPercipienti").Value = Id_percipienti
         rrcd1.Fields("impiva").Value = Check1.CheckState * 1
         ' The withholding rate is kept only when the box is checked and is otherwise saved as 0.
