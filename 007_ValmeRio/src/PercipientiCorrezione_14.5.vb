@@ -67,6 +67,7 @@ Partial Friend Class PercipientiCorrezione_14
         ' idContatto 0 below. The line carrying the contact is kept and reused, so its identity
         ' survives a correction. Rows with a null idcontatto are not matched either, because NULL
         ' > 0 is unknown in SQL.
+        cn.BeginTrans()
         TblOutput = "Delete FROM PartitaDoppia "
         TblOutput = TblOutput & " WHERE NumeroTransazione = "
         TblOutput = TblOutput & N_transizione
@@ -78,7 +79,7 @@ Partial Friend Class PercipientiCorrezione_14
         TblInput = "delete from partitadoppiacofinanziatori where NumeroTransazione = " & N_transizione & " And idsede = " & Sede_Passaggio
         EseguiSqlComm(TblInput)
 
-        On Error Resume Next
+        On Error GoTo Errore_Partita
         ' After the delete this normally returns only the contact line. A new one is added only
         ' when none exists yet.
         TblOutput = "Select * from PartitaDoppia"
@@ -87,6 +88,7 @@ Partial Friend Class PercipientiCorrezione_14
         TblOutput = TblOutput & " And idsede = " & Sede_Passaggio
 
         rrcd4.Open(TblOutput, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic, -1)
+        On Error Resume Next
         If rrcd4.EOF Then
             rrcd4.AddNew()
         End If
@@ -162,6 +164,7 @@ Partial Friend Class PercipientiCorrezione_14
         rrcd4.Fields("AValuta").Value = rrcd4.Fields("importoprelievi").Value * 0
 
 
+        On Error GoTo Errore_Partita
         rrcd4.Update()
 
         On Error Resume Next
@@ -237,13 +240,16 @@ Partial Friend Class PercipientiCorrezione_14
             End If
             rrcd4.Fields("DValuta").Value = rrcd4.Fields("importodepositi").Value * 0
             rrcd4.Fields("AValuta").Value = rrcd4.Fields("importoprelievi").Value * 0
+            On Error GoTo Errore_Partita
             rrcd4.Update()
+            On Error Resume Next
 no:
             rrcd0.Update()
             rrcd0.MoveNext()
         Loop
         rrcd0.Close()
         rrcd4.Close()
+        cn.CommitTrans()
         ' Schedules are updated only after both recordsets are closed, so they see the full set of
         ' lines.
         AggiornaScadenziari(N_transizione, Sede_Passaggio, False)
@@ -336,6 +342,16 @@ vediamo:
 Errore_Testa:
         ' Resume clears the error state and jumps to the shared cleanup.
         Resume vediamo
+Errore_Partita:
+        MsgBox(Err.Description)
+        Resume Annulla_Partita
+Annulla_Partita:
+        On Error Resume Next
+        rrcd4.CancelUpdate()
+        rrcd0.Close()
+        rrcd4.Close()
+        cn.RollbackTrans()
+        Exit Sub
     End Sub
     Private Sub Carica_Valuta()
         C_Valuta = 1001
