@@ -475,5 +475,12 @@ Partial Friend Class PercipientiCorrezione_14
 
     End Sub
 
+    Private Sub DCBItem_PreviewKeyDown(sender As Object, e As System.Windows.Forms.PreviewKeyDownEventArgs) Handles DCBItem.PreviewKeyDown
+        ' Tab is treated as an input key here so that KeyPress receives it and runs the project check.
+        If e.KeyData = System.Windows.Forms.Keys.Tab Then
+            e.IsInputKey = True
+        End If
+    End Sub
+
 
 End Class
