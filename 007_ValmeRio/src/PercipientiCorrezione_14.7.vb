@@ -488,9 +488,11 @@ Partial Class PercipientiCorrezione_14
 			End If
 			DataReport.Text = strData_InputString
 
-			' CDate on DataPercipienti.Text assumes that field was already validated by its own
-			' Enter handler. A failed check also clears the project text, forcing the project to
-			' be chosen again.
+			' CDate on DataPercipienti.Text runs only once that field holds a valid date. A failed
+			' check also clears the project text, forcing the project to be chosen again.
+			If Not IsDate(DataPercipienti.Text) Then
+				DataPercipienti.Focus() : Exit Sub
+			End If
 			If Not ControllaDate(CDate(DataPercipienti.Text), CDate(DataReport.Text), C_ProgettoRendiconto, Sede_Passaggio) Then
 				MsgBox(S_WrongDate, MsgBoxStyle.Critical)
 				DcProgetto.Text = ""
