@@ -88,7 +88,7 @@ Partial Friend Class PercipientiInserimento_14
             rrcd1.Update()
             rrcd0.MoveNext()
         End While
-        rrcd1.Close()
+        If rrcd1.State = ObjectStateEnum.adStateOpen Then rrcd1.Close()
         rrcd0.Close()
         ' Amounts that arrived as NULL are set to 0, matching the NOT NULL default 0 of the
         ' scratch table.
