@@ -117,14 +117,10 @@ Partial Friend Class PercipientiInserimento_14
             If IsNt(DataGrid1.Rows.Count) = True Then
                 Exit Sub
             End If
-            Dim Cn As New ADODB.Connection
-            Cn.Open()
             ' The row is found by the IdAutonumber cell of the current grid row, so a row must be
             ' selected.
             Stringa_elimina = "delete  from " & Tabella_Percipienti & " where idautonumber =" & CLng(DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("IdAutonumber").Value)
-            Cn.Execute(Stringa_elimina)
-            Cn.Close()
-            Cn = Nothing
+            EseguiSqlComm(Stringa_elimina)
 
             ' From here to the end, errors while refreshing the grid and total are skipped, so the
             ' delete already done is not reported as a failure.
