@@ -320,6 +320,7 @@ Partial Friend Class PercipientiInserimento_14
         TraduciFormDataGrid_PercipientiInserimento()
     End Sub
     Private Sub Salvataggio_dettaglio()
+        On Error GoTo ErroreSalvataggio
         ' When a detail id is set, that row is edited in place; otherwise a new row is appended.
         If IsNt(Id_Percipienti_dettaglio) = False Then
             TblInput = "Select * from " & Tabella_Percipienti & " where idautonumber=" & Id_Percipienti_dettaglio
@@ -373,6 +374,19 @@ Partial Friend Class PercipientiInserimento_14
         Ridimensiona_dettaglio()
 
         S_Totaleemolumento()
+        Exit Sub
+
+ErroreSalvataggio:
+        Dim NumeroErrore As Integer = Err.Number
+        Dim FonteErrore As String = Err.Source
+        Dim DescrizioneErrore As String = Err.Description
+        If rrcd1.State <> ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> EditModeEnum.adEditNone Then
+                rrcd1.CancelUpdate()
+            End If
+            rrcd1.Close()
+        End If
+        Err.Raise(NumeroErrore, FonteErrore, DescrizioneErrore)
 
     End Sub
     ''' <summary>
