@@ -71,7 +71,7 @@ Partial Friend Class PercipientiInserimento_14
         ' The rounding account comes from tabellacontiutili row 17; if the row or its account is
         ' missing, a warning is shown and no transaction is written.
         rrcd22.Open("select * from tabellacontiutili where id = 17", cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
-        If Not rrcd22.EOF Then
+        If Not rrcd22.EOF AndAlso Not IsDBNull(rrcd22("idconto").Value) Then
             C_Conto = rrcd22("idconto").Value
             rrcd22.Close()
         Else
@@ -133,8 +133,8 @@ Partial Friend Class PercipientiInserimento_14
                 ' The caller's iii becomes the transaction number of this row.
                 .Fields("numerotransazione").Value = iii
                 .Fields("idprogettorendiconto").Value = C_ProgettoRendiconto
-                ' From here on, errors in the remaining field writes and in Update are passed over
-                ' without a message.
+                ' From here on, errors in the remaining field writes are passed over without a
+                ' message; errors in Update are passed to the caller.
                 On Error Resume Next
                 .Fields("DValuta").Value = 0
                 .Fields("AValuta").Value = 0
@@ -148,6 +148,7 @@ Partial Friend Class PercipientiInserimento_14
                 End If
                 .Fields("DValuta").Value = .Fields("importodepositi").Value * 0
                 .Fields("AValuta").Value = .Fields("importoprelievi").Value * 0
+                On Error GoTo 0
                 .Update()
             End With
 
