@@ -54,6 +54,11 @@ Partial Friend Class PercipientiInserimento_14
             Errore_Dati = True
             Exit Sub
         End If
+        If Not IsNumeric(Emolumentolordo.Text) Then
+            MsgBox(S_ErrImporto(), MsgBoxStyle.OkOnly)
+            Errore_Dati = True
+            Exit Sub
+        End If
 
         ' registra
         RegistraStipendi()

@@ -8,7 +8,7 @@ Partial Class PercipientiInserimento_14
     ''' </summary>
     Private Sub RegistraStipendi()
         ' From here a failing statement is skipped and the next one runs. For example, empty
-        ' amount text leaves vn and totBase at 0.
+        ' TotaleImponibile text leaves irpefL at 0.
         On Error Resume Next
         Ridimensiona_dettaglio()
         Dim vn As Double
