@@ -25,10 +25,7 @@ Partial Friend Class PercipientiInserimento_14
         If IsNt(Me.DataGrid1.Rows(Me.DataGrid1.CurrentRow.Index).Cells.Item("idconto").Value) = True Then
         Else
             Cd_conto = Me.DataGrid1.Rows(Me.DataGrid1.CurrentRow.Index).Cells.Item("idconto").Value
-            Dim Prg As Double = Progetto_Collegato(Cd_conto)
-            If Prg > 10000001 Then
-                C_ProgettoRendiconto = Prg
-            End If
+            C_ProgettoRendiconto = Me.DataGrid1.Rows(Me.DataGrid1.CurrentRow.Index).Cells.Item("idprogetto").Value
             CaricaDcBItem()
             Me.DCBItem.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", Cd_conto)
         End If
@@ -56,9 +53,8 @@ Partial Friend Class PercipientiInserimento_14
         Else
             Ref_Nr.Text = Me.DataGrid1.Rows(Me.DataGrid1.CurrentRow.Index).Cells.Item("Ref_Nr").Value
         End If
-        ' The row's own idprogetto is assigned only here, after CaricaDcBItem has already run. The
-        ' account list above is therefore built from Progetto_Collegato's value when it is above
-        ' 10000001, and otherwise from whatever C_ProgettoRendiconto held before.
+        ' The row's own idprogetto is also assigned before CaricaDcBItem runs, so the account list
+        ' above is built for the row's project. It is assigned again here for rows with no account.
         C_ProgettoRendiconto = Me.DataGrid1.Rows(Me.DataGrid1.CurrentRow.Index).Cells.Item("idprogetto").Value
     End Sub
     Private Sub Prepara_inserimento()
@@ -231,8 +227,9 @@ Partial Friend Class PercipientiInserimento_14
             e.Handled = True
             If Not ControllaDate(CDate(DataPercipienti.Text), CDate(DataReport.Text), C_ProgettoRendiconto, Id_SedeGlobale) Then
                 MsgBox(S_WrongDate, MsgBoxStyle.Critical)
-                ' Only the text is cleared here; C_ProgettoRendiconto keeps its value.
+                ' The text and C_ProgettoRendiconto are both cleared here.
                 DcProgetto.Text = ""
+                C_ProgettoRendiconto = 0
                 DataPercipienti.Focus()
                 Exit Sub
             End If
