@@ -100,6 +100,8 @@ Friend Class PercipientiPagamenti
 
         Registra_PrimaNota()
 
+        Call Close_rrcd()
+
         Cursor = Cursors.Default
 
 
@@ -201,7 +203,8 @@ Friend Class PercipientiPagamenti
         TblInput = TblInput & " (PercipientiTesta.nettoinPercipienti-PercipientiTesta.AccontiPagamenti) AS SaldoPercipienti,"
         TblInput = TblInput & " PercipientiTesta.idPercipienti AS PercipientiTesta_idPercipienti, "
         TblInput = TblInput & " PercipientiDettaglio.idPercipienti, "
-        TblInput = TblInput & " sum(PercipientiDettaglio.eurodepositi-PercipientiDettaglio.europrelievi), "
+        TblInput = TblInput & " (select sum(D.eurodepositi-D.europrelievi) from PercipientiDettaglio as D "
+        TblInput = TblInput & " where D.idPercipienti = PercipientiTesta.idPercipienti), "
 
         TblInput = TblInput & " (select  "
         TblInput = TblInput & " sum(ImportoAvere-importodare) from percipientiIrpef "
@@ -803,7 +806,7 @@ EventExitSub:
         sql = sql & vbCrLf & " IDContatto, "
         sql = sql & vbCrLf & " IDprogetto, "
         sql = sql & vbCrLf & " sum(ImportoLordo) as ImportoLordo, "
-        sql = sql & vbCrLf & " sum(SaldoPercipienti) as SaldoPercipienti, "
+        sql = sql & vbCrLf & " sum(case when Debito_Credito = 'Credito' then -SaldoPercipienti else SaldoPercipienti end) as SaldoPercipienti, "
         sql = sql & vbCrLf & " IDprogetto"
         sql = sql & vbCrLf & " FROM "
         sql = sql & vbCrLf & " tmpStampapercipienti" & NomePC
@@ -977,7 +980,7 @@ EventExitSub:
                 " PercipientiTesta_IdPercipienti as idpercipienti" & vbCrLf &
                 " FROM " & vbCrLf &
                 " tmpStampapercipienti" & NomePC & vbCrLf &
-                " where not PagamentoSiNo=0 and idcontatto = " & rrcd11.Fields("idContatto").Value,
+                " where not PagamentoSiNo=0 and idcontatto = " & rrcd11.Fields("idContatto").Value & " and IDprogetto = " & idprogetto,
             cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
             Do While Not rrcd0.EOF
@@ -1079,10 +1082,11 @@ EventExitSub:
             ' Second pass over the same ticked heads. It runs after all journal rows of the
             ' transaction have been added.
             rrcd0.Open("SELECT " & vbCrLf &
-                " PercipientiTesta_IdPercipienti as idpercipienti" & vbCrLf &
+                " PercipientiTesta_IdPercipienti as idpercipienti," & vbCrLf &
+                " SaldoPercipienti" & vbCrLf &
                 " FROM " & vbCrLf &
                 " tmpStampapercipienti" & NomePC & vbCrLf &
-                " where not PagamentoSiNo=0 and idcontatto = " & rrcd11.Fields("idContatto").Value,
+                " where not PagamentoSiNo=0 and idcontatto = " & rrcd11.Fields("idContatto").Value & " and IDprogetto = " & idprogetto,
             cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
             Do While Not rrcd0.EOF
@@ -1095,10 +1099,10 @@ EventExitSub:
                 Else
 
                     rrcd1.Fields("DataPagamento").Value = Iddata.Text
-                    ' The head is settled at its full net amount. With AccontiPagamenti equal to
-                    ' NettoInPercipienti, its balance becomes 0, so the HAVING clause in
+                    ' The amount paid now is added to the head's payments. When AccontiPagamenti
+                    ' reaches NettoInPercipienti, its balance becomes 0, so the HAVING clause in
                     ' Azzera_reg drops it from the next list.
-                    rrcd1.Fields("AccontiPagamenti").Value = rrcd1.Fields("NettoInPercipienti").Value
+                    rrcd1.Fields("AccontiPagamenti").Value = rrcd1.Fields("AccontiPagamenti").Value + rrcd0.Fields("SaldoPercipienti").Value
                     rrcd1.Update()
 
                     rrcd25.AddNew()
@@ -1109,9 +1113,9 @@ EventExitSub:
                     rrcd25.Fields("IdGruppo").Value = Conto_Collegato(rrcd25.Fields("idconto").Value)
 
                     rrcd25.Fields("importoprelievi").Value = 0
-                    ' The logged amount is the head's full net. Ridimensiona_riepilogo shows it as
-                    ' importoPrelievi+europrelievi, which is 0 + net.
-                    rrcd25.Fields("europrelievi").Value = rrcd1.Fields("NettoInPercipienti").Value
+                    ' The logged amount is the amount paid now. Ridimensiona_riepilogo shows it as
+                    ' importoPrelievi+europrelievi, which is 0 + that amount.
+                    rrcd25.Fields("europrelievi").Value = rrcd0.Fields("SaldoPercipienti").Value
 
                     rrcd25.Fields("numerotransazione").Value = idTransazione
                     rrcd25.Fields("idsede").Value = Id_SedeGlobale
@@ -1215,12 +1219,12 @@ EventExitSub:
         End If
     End Sub
     ''' <summary>
-    ''' Cell 9 is Importoirpef in the Ridimensiona column order.
+    ''' Cell 10 is SaldoPercipienti in the Ridimensiona column order.
     ''' </summary>
     Private Sub ImportoPagamento_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ImportoPagamento.Enter
         On Error Resume Next
 
-        ImportoPagamento.Text = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells(9).Value
+        ImportoPagamento.Text = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells(10).Value
         With ImportoPagamento
             .Select(0, Len(ImportoPagamento.Text))
         End With
