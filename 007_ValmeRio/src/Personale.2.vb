@@ -92,9 +92,9 @@ Partial Friend Class Personale
             rrcd1.AddNew()
         End If
 
-        ' From here on, a failing field assignment or Update is skipped and the remaining lines
-        ' still run. Errors no longer reach errore_gestito.
-        On Error Resume Next
+        ' From here on, a failing field assignment or Update stops the save and is reported
+        ' by errore_gestito.
+        On Error GoTo errore_gestito
         rrcd1("idprogetto").Value = C_Progetto
         rrcd1("idsede").Value = C_Sede
 
