@@ -619,7 +619,7 @@ sx:
             sql = "select * from TabellaRiepilogoProgetti where idconto = " & rrcd0.Fields("idconto").Value
             If Not IsNothing.isnt(rrcd0.Fields("idsedecompetenza").Value) Then
                 sql = sql & vbCrLf & " and "
-                sql = sql & vbCrLf & " idsedecompetenza =" & Controlla_Likestringa(rrcd0.Fields("idsedeamm").Value)
+                sql = sql & vbCrLf & " idsedecompetenza =" & Controlla_Likestringa(rrcd0.Fields("idsedecompetenza").Value)
             End If
             If Not IsNothing.isnt(rrcd0.Fields("idprogettoadmin").Value) Then
                 sql = sql & vbCrLf & " and "
@@ -706,7 +706,7 @@ sx:
         EseguiSqlCommTmp(sql)
         sql = " Update TabellaRiepilogoProgetti set "
         sql = sql & vbCrLf & " idrisorsa "
-        sql = sql & vbCrLf & " =0 where 1 is null "
+        sql = sql & vbCrLf & " =0 where idrisorsa is null "
         EseguiSqlCommTmp(sql)
 
         sql = " Update TabellaRiepilogoProgetti set "
