@@ -60,9 +60,10 @@ Friend Class PreparaFilesExecSede
 		sql = sql & vbCrLf & " From elencosedi "
 		sql = sql & vbCrLf & " ORDER BY città"
 
-		' This only sets the branch shown at start. Id_sede is not set here, so the export uses
-		' its current value until a branch is committed in the list.
+		' This sets the branch shown at start, and Id_sede with it, so the export uses that
+		' branch until another one is committed in the list.
 		C_Sede = 1
+		Id_sede = C_Sede
 
 		CaricaCB(DCSede, sql, "Città", "idsede")
 
