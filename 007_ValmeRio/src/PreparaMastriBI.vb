@@ -102,6 +102,7 @@ Partial Friend Class PreparaMastriBI
 
         ' This rewrites DataInizio0.Text, so the dates below must be read after this call.
         Carica_Date_Bilancio()
+        If Not IsDate(DataInizio1.Text) Or Not IsDate(DataFine.Text) Then Exit Sub
         ' Balances use the year start for both DataComodo and DateStart, so they run from 1
         ' January of the chosen year up to DataFine.
         DataComodo = DateSerial(Year(CDate(DataInizio0.Text)), Month(CDate(DataInizio0.Text)), Day(CDate(DataInizio0.Text)))
@@ -128,7 +129,7 @@ Partial Friend Class PreparaMastriBI
         If Not IsNothing.IsNt(Id_SedeAmm) Then
             MyXl.Application.Cells(2, 5).Value = "Field  :" & CaricaValore("elencosedi", "città", "idsede", Id_SedeAmm)
         End If
-        If Not IsNothing.IsNt(Id_SedeAmm) Then
+        If Not IsNothing.IsNt(Id_Valuta) Then
             MyXl.Application.Cells(3, 1).Value = "Curr.:" & CaricaValore("Valute", "descrizione", "id", Id_Valuta)
         End If
 
@@ -195,6 +196,7 @@ Partial Friend Class PreparaMastriBI
 
         TblInput = ""
         Carica_Date_Bilancio()
+        If Not IsDate(DataInizio1.Text) Or Not IsDate(DataFine.Text) Then Exit Sub
         ' DataComodo carries the year start and DateStart the chosen period start, so the query
         ' receives both dates.
         DataComodo = DateSerial(Year(CDate(DataInizio0.Text)), Month(CDate(DataInizio0.Text)), Day(CDate(DataInizio0.Text)))
@@ -223,7 +225,7 @@ Partial Friend Class PreparaMastriBI
         If Not IsNothing.IsNt(Id_SedeAmm) Then
             MyXl.Application.Cells(2, 5).Value = "Field  :" & CaricaValore("elencosedi", "città", "idsede", Id_SedeAmm)
         End If
-        If Not IsNothing.IsNt(Id_SedeAmm) Then
+        If Not IsNothing.IsNt(Id_Valuta) Then
             MyXl.Application.Cells(3, 1).Value = "Curr.:" & CaricaValore("Valute", "descrizione", "id", Id_Valuta)
         End If
 
@@ -269,6 +271,7 @@ Errore:
         RaggruppaSedeAmm = False
 
         Carica_Date_Bilancio()
+        If Not IsDate(DataInizio1.Text) Or Not IsDate(DataFine.Text) Then Exit Sub
 
         DataComodo = DateSerial(Year(CDate(DataInizio0.Text)), Month(CDate(DataInizio0.Text)), Day(CDate(DataInizio0.Text)))
         DateStart = DateSerial(Year(CDate(DataInizio0.Text)), Month(CDate(DataInizio0.Text)), Day(CDate(DataInizio0.Text)))
@@ -293,7 +296,7 @@ Errore:
             MyXl.Application.Cells(2, 5).Value = "Field  :" & CaricaValore("elencosedi", "città", "idsede", Id_SedeAmm)
         End If
 
-        If Not IsNothing.IsNt(Id_SedeAmm) Then
+        If Not IsNothing.IsNt(Id_Valuta) Then
             MyXl.Application.Cells(3, 1).Value = "Curr.:" & CaricaValore("Valute", "descrizione", "id", Id_Valuta)
         End If
 
@@ -330,6 +333,7 @@ Errore:
         RaggruppaSede = CBool(Check2.CheckState)
         RaggruppaValuta = CBool(Check3.CheckState)
 
+        If Not IsDate(DataInizio0.Text) Or Not IsDate(DataInizio1.Text) Or Not IsDate(DataFine.Text) Then MsgBox(S_WrongDate()) : Exit Sub
         DataComodo = DateSerial(Year(CDate(DataInizio0.Text)), Month(CDate(DataInizio0.Text)), Day(CDate(DataInizio0.Text)))
         DateStart = DateSerial(Year(CDate(DataInizio1.Text)), Month(CDate(DataInizio1.Text)), Day(CDate(DataInizio1.Text)))
         DateEnd = DateSerial(Year(CDate(DataFine.Text)), Month(CDate(DataFine.Text)), Day(CDate(DataFine.Text)))
@@ -386,6 +390,8 @@ Errore:
         RaggruppaSede = CBool(Check2.CheckState)
         RaggruppaValuta = CBool(Check3.CheckState)
 
+        If Not IsDate(DataInizio0.Text) Or Not IsDate(DataInizio1.Text) Or Not IsDate(DataFine.Text) Then MsgBox(S_WrongDate()) : Exit Sub
+        DataComodo = DateSerial(Year(CDate(DataInizio0.Text)), Month(CDate(DataInizio0.Text)), Day(CDate(DataInizio0.Text)))
         DateStart = DateSerial(Year(CDate(DataInizio0.Text)), Month(CDate(DataInizio0.Text)), Day(CDate(DataInizio0.Text)))
         DateEnd = DateSerial(Year(CDate(DataFine.Text)), Month(CDate(DataFine.Text)), Day(CDate(DataFine.Text)))
 
@@ -494,7 +500,7 @@ Errore:
     Private Sub DataCombo2_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles DataCombo2.SelectionChangeCommitted
         If DataCombo2.SelectedValue Is Nothing Then Exit Sub
         On Error Resume Next
-        ContoFine = DataCombo2.SelectedValue.text
+        ContoFine = DataCombo2.Text
         Command24.Enabled = True
         Command2.Enabled = True
         Command1.Enabled = True
@@ -718,7 +724,7 @@ seconda:
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
         If KeyAscii = 13 Or KeyAscii = 9 Then
             ' The year start is derived from the period start: 15/03/2024 gives 01/01/2024.
-            DataInizio0.Text = DateSerial(Year(CDate(DataInizio1.Text)), 1, 1)
+            If IsDate(DataInizio1.Text) Then DataInizio0.Text = DateSerial(Year(CDate(DataInizio1.Text)), 1, 1)
 
             DataFine.Focus()
         End If
@@ -808,6 +814,7 @@ seconda:
         Id_SedeAmm = 0
         Id_Valuta = 0
         ' Prende la prima data dalla contabilità
+        If IsNothing.IsNt(NomeContabilità) Then NomeContabilità = "Partitadoppia"
         TblInput3 = "select min(datatransazione) as iddate from " & NomeContabilità & ""
 
 
@@ -826,8 +833,6 @@ seconda:
             rrcd20.Close()
         End If
 
-
-        If IsNothing.IsNt(NomeContabilità) Then NomeContabilità = "Partitadoppia"
 
         On Error Resume Next
         On Error Resume Next
@@ -880,9 +885,9 @@ Errore:
         ' AppStarting.
         MyXl.Application.Visible = False
         Dim Titolo As String
-        ' Day and month are not zero-padded: numero "12" with end date 05/03/2024 gives
-        ' "12Mastri532024".
-        Titolo = numero & "Mastri" & Day(CDate(DataFine.Text)) & Month(CDate(DataFine.Text)) & Year(CDate(DataFine.Text))
+        ' Day and month are zero-padded: numero "12" with end date 05/03/2024 gives
+        ' "12Mastri05032024".
+        Titolo = numero & "Mastri" & Format(Day(CDate(DataFine.Text)), "00") & Format(Month(CDate(DataFine.Text)), "00") & Year(CDate(DataFine.Text))
         SalvaXls(Titolo)
         Me.Cursor = Cursors.Default
 
