@@ -138,12 +138,14 @@ ErrorHandler:
 	''' The tables must be prepared before the report opens, so this order has to stay.
 	''' </summary>
 	Private Sub Command2_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command2.Click
+		If Not IsDate(DataInizio1.Text) OrElse Not IsDate(DataFine.Text) Then Carica_Date_Bilancio() : Exit Sub
 		ElaboraMastriAcces()
 		Me.Cursor = System.Windows.Forms.Cursors.AppStarting
 		AccessReport(Percorso_db, "ContiSottocontiBaseSaldi5Cur", 2)
 		Me.Cursor = System.Windows.Forms.Cursors.Default
 	End Sub
 	Private Sub Command27_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command27.Click
+		If Not IsDate(DataInizio1.Text) OrElse Not IsDate(DataFine.Text) Then Carica_Date_Bilancio() : Exit Sub
 		ElaboraFornitoriAcces()
 		Me.Cursor = System.Windows.Forms.Cursors.AppStarting
 		AccessReport(Percorso_db, "ContiSottocontiFornitori48Cur", 2)
@@ -151,16 +153,18 @@ ErrorHandler:
 	End Sub
 
 	Private Sub Check1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Check1.CheckedChanged
-		If Check1.CheckState = System.Windows.Forms.CheckState.Checked Then Escluso = True
+		Escluso = (Check1.CheckState = System.Windows.Forms.CheckState.Checked)
 
 	End Sub
 	Private Sub Command30_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command30.Click
+		If Not IsDate(DataInizio1.Text) OrElse Not IsDate(DataFine.Text) Then Carica_Date_Bilancio() : Exit Sub
 		ElaboraMastriAcces()
 		Me.Cursor = System.Windows.Forms.Cursors.AppStarting
 		AccessReport(Percorso_db, "ContiSottocontiBase8Cur", 2)
 		Me.Cursor = System.Windows.Forms.Cursors.Default
 	End Sub
 	Private Sub Command7_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command7.Click
+		If Not IsDate(DataInizio1.Text) OrElse Not IsDate(DataFine.Text) Then Carica_Date_Bilancio() : Exit Sub
 		ElaboraFornitoriAcces()
 		Me.Cursor = System.Windows.Forms.Cursors.AppStarting
 		AccessReport(Percorso_db, "ContiSottocontiBaseSaldiFornitori5Cur", 2)
@@ -183,6 +187,7 @@ ErrorHandler:
 		Me.Visible = True
 		On Error Resume Next
 		Azzera()
+		C_Valuta = Id_Valuta
 Invalid:
 	End Sub
 	Private Sub ElaboraMastriAcces()
