@@ -359,19 +359,19 @@ FineEsportazione:
         cn.Execute(sql)
         'salva
         MyXl.Application.Visible = False
-        ' Day, month and year are joined without padding, so day 1 month 12 and day 11 month 2
-        ' both give "112" before the year.
-        NomeFile = "Ledgers_" & Day(DataFine.Text) & Month(DataFine.Text) & Year(DataFine.Text)
+        ' Day and month are padded to two digits each, so day 1 month 12 and day 11 month 2
+        ' give different names.
+        NomeFile = "Ledgers_" & Format(Day(DataFine.Text), "00") & Format(Month(DataFine.Text), "00") & Year(DataFine.Text)
         SalvaXls(NomeFile)
         'usciva
         On Error Resume Next
         sql = "Drop view EstraiMastri" & NomePc
         cn.Execute(sql)
         Exit Sub
-' Resume Next continues after the failing statement, so the export carries on after the message.
+' After the message the export stops; the view is dropped again at the start of the next run.
 Errore: 
         MsgBox(Err.Description)
-        Resume Next
+        Exit Sub
 	End Sub
 
 End Class
