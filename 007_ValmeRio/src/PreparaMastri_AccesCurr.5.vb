@@ -54,8 +54,8 @@ Partial Friend Class PreparaMastri_AccesCurr
         End If
 
 
-        ' Any error from here on, in building the query or exporting, is skipped silently.
-        On Error Resume Next
+        ' Any error from here on, in building the query or exporting, shows a message and ends the procedure.
+        On Error GoTo estrazioneFallita
 
         sql = " SELECT  "
         sql = sql & vbCrLf & " gruppicoge.Category"
@@ -228,10 +228,10 @@ Partial Friend Class PreparaMastri_AccesCurr
         MyXl.Application.Visible = 0
 
         If IsNt(NomeFile) Then
-            ' Day and month are not zero-padded, so the name length varies with the date.
-            NomeFile = "Deb-Creditors" & Day(DataFine.Text) & Month(DataFine.Text) & Year(DataFine.Text)
+            ' Day and month are zero-padded, so day 1 month 12 and day 11 month 2 give different names.
+            NomeFile = "Deb-Creditors" & Format(Day(DataFine.Text), "00") & Format(Month(DataFine.Text), "00") & Year(DataFine.Text)
         Else
-            NomeFile = "Deb_Creditors" & Day(DataFine.Text) & Month(DataFine.Text) & Year(DataFine.Text)
+            NomeFile = "Deb_Creditors" & Format(Day(DataFine.Text), "00") & Format(Month(DataFine.Text), "00") & Year(DataFine.Text)
         End If
 
         SalvaXls(NomeFile)
@@ -247,6 +247,9 @@ problemi:
         MsgBox((Err.Description))
         ' Execution returns to the statement after the one that failed.
         Resume Next
+estrazioneFallita:
+        MsgBox((Err.Description))
+        Exit Sub
 
     End Sub
 
