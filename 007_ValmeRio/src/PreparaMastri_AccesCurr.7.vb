@@ -253,12 +253,12 @@ Partial Friend Class PreparaMastri_AccesCurr
         MyXl.Application.Visible = False
 
         ' NomeFile is a form field, so the first export from this form uses a hyphen and later
-        ' ones an underscore. Day and month are not zero-padded: day 5 of month 3 gives "53"
+        ' ones an underscore. Day and month are zero-padded: day 5 of month 3 gives "0503"
         ' before the year.
         If IsNt(NomeFile) Then
-            NomeFile = "BalancesDeb-Creditors" & Day(DataFine.Text) & Month(DataFine.Text) & Year(DataFine.Text)
+            NomeFile = "BalancesDeb-Creditors" & Day(DataFine.Text).ToString("00") & Month(DataFine.Text).ToString("00") & Year(DataFine.Text)
         Else
-            NomeFile = "BalancesDeb_Creditors" & Day(DataFine.Text) & Month(DataFine.Text) & Year(DataFine.Text)
+            NomeFile = "BalancesDeb_Creditors" & Day(DataFine.Text).ToString("00") & Month(DataFine.Text).ToString("00") & Year(DataFine.Text)
         End If
         SalvaXls(NomeFile)
 
