@@ -860,7 +860,7 @@ EndOfPartite:
             MyXl.Application.Range(Stringa).Select()
             ' These are column positions in the select order above. Changing the select list
             ' shifts them.
-            Dim w As Integer() = {11, 12, 13, 14, 15}
+            Dim w As Integer() = {11, 12, 13, 15, 16}
             MyXl.Application.Selection.Subtotal(GroupBy:=1, Function:=Microsoft.Office.Interop.Excel.XlConsolidationFunction.xlSum, TotalList:=w, Replace:=False, PageBreaks:=False, SummaryBelowData:=True)
             MyXl.Application.Selection.Subtotal(GroupBy:=3, Function:=Microsoft.Office.Interop.Excel.XlConsolidationFunction.xlSum, TotalList:=w, Replace:=False, PageBreaks:=False, SummaryBelowData:=True)
             MyXl.Application.Selection.Subtotal(GroupBy:=6, Function:=Microsoft.Office.Interop.Excel.XlConsolidationFunction.xlSum, TotalList:=w, Replace:=False, PageBreaks:=False, SummaryBelowData:=True)
@@ -977,7 +977,7 @@ EndOfPartite:
         sql = sql & vbCrLf & ",  DataTransazione "
         sql = sql & vbCrLf & ",  NumeroTransazione"
         ExportRsetInXls("A5", sql)
-        Dim ScriviDaColonna2 As Integer() = {13, 14, 15, 16, 17, 19, 20}
+        Dim ScriviDaColonna2 As Integer() = {14, 15, 16, 17, 18, 20, 21}
         Stringa = "A4:W" & N_RigheRset + 5
         '/////*******************************
         MyXl.Application.Visible = True
@@ -1008,9 +1008,9 @@ EndOfPartite:
         cn.Execute(sql)
 
         MyXl.Application.Visible = False
-        ' Day and month are not zero-padded. Day 11 month 1 and day 1 month 11 both give "111"
-        ' before the year, and so produce the same file name.
-        NomeFile = "Bookkeeping_" & Microsoft.VisualBasic.DateAndTime.Day(DataFine.Text) & Microsoft.VisualBasic.DateAndTime.Month(DataFine.Text) & Microsoft.VisualBasic.DateAndTime.Year(DataFine.Text)
+        ' Day and month are zero-padded to two digits each. Day 11 month 1 gives "1101" and day 1
+        ' month 11 gives "0111" before the year.
+        NomeFile = "Bookkeeping_" & Format(Microsoft.VisualBasic.DateAndTime.Day(DataFine.Text), "00") & Format(Microsoft.VisualBasic.DateAndTime.Month(DataFine.Text), "00") & Microsoft.VisualBasic.DateAndTime.Year(DataFine.Text)
         SalvaXls(NomeFile)
 
         Exit Sub
