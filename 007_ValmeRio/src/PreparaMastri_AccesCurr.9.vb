@@ -129,7 +129,7 @@ Partial Class PreparaMastri_AccesCurr
         Call ExportRsetInXls("A5", sql)
         ' These are column positions within the exported range that get summed at each project
         ' break.
-        Dim miovett() As Integer = {13, 14, 15, 16, 17, 19, 20}
+        Dim miovett() As Integer = {14, 15, 16, 17, 18, 20, 21}
         ' The range runs from row 4 to N_RigheRset + 5. For example, 100 rows give A4:W105.
         Stringa = "A4:W" & N_RigheRset + 5
         MyXl.Application.Visible = True
@@ -144,27 +144,30 @@ Partial Class PreparaMastri_AccesCurr
             MyXl.Application.Visible = False
         End If
         If IsNt(NomeFile) Then
-            ' Day and month have no zero padding. Day 1 of month 12 and day 11 of month 2 both
-            ' produce "112" before the year.
-            NomeFile = "Journal_" & DateAndTime.Day(CDate(DataFine.Text)) & Month(CDate(DataFine.Text)) & Year(CDate(DataFine.Text))
+            ' Day and month are zero-padded, so day 1 of month 12 and day 11 of month 2 differ.
+            NomeFile = "Journal_" & Format(DateAndTime.Day(CDate(DataFine.Text)), "00") & Format(Month(CDate(DataFine.Text)), "00") & Year(CDate(DataFine.Text))
         Else
-            NomeFile = "Journal_" & DateAndTime.Day(CDate(DataFine.Text)) & Month(CDate(DataFine.Text)) & Year(CDate(DataFine.Text))
+            NomeFile = "Journal_" & Format(DateAndTime.Day(CDate(DataFine.Text)), "00") & Format(Month(CDate(DataFine.Text)), "00") & Year(CDate(DataFine.Text))
         End If
         Call SalvaXls(NomeFile)
         On Error Resume Next
-        sql = "Drop view EstraiMastri" & NomePc
+        sql = "Drop view EstraiMastriJou" & NomePc
         cn.Execute(sql)
         Exit Sub
-' Resume Next continues after the failing line, so the export goes on after the message.
+' After the message the export stops; the view is dropped again at the start of the next run.
 L0:
         MsgBox(Err.Description)
-        Resume Next
+        Exit Sub
     End Sub
     Private Sub Button4_Click(sender As System.Object, e As System.EventArgs) Handles Button4.Click
         On Error Resume Next
 
         ' With either date empty, the button does nothing and shows no message.
         If IsNt(DataInizio1.Text) Or IsNt(DataFine.Text) Then Exit Sub
+        If Not IsDate(DataInizio1.Text) Or Not IsDate(DataFine.Text) Then
+            MsgBox(S_WrongDate())
+            Exit Sub
+        End If
         Call Carica_Date_Bilancio()
 
         ' The report starts from DataInizio0, read after Carica_Date_Bilancio runs, not from
