@@ -217,9 +217,10 @@ Uscita_Vari:
 
         Crea_Excel_Bilancio(CDate(DataInizio1.Text), CDate(DataFine.Text), C_Progetto, C_Sede, C_Stato)
 
+Fine_Bilancio:
 		Exit Sub
 EseguiBilancio: 
-		Resume Uscita_Vari
+		Resume Fine_Bilancio
 	End Sub
 	
 	' carica la data di inizio bilancio donor data iniziale e finale
@@ -589,7 +590,7 @@ Continua_45:
                 If Not IsNt(rrcd10.Fields("idareabil").Value) Then
                     sql = sql & vbCrLf & " and IdAreabil = " & rrcd10.Fields("idareabil").Value
                 End If
-                sql = sql & vbCrLf & " and IdGruppoCoge = " & rrcd10.Fields("IdGruppoCoge").Value
+                sql = sql & vbCrLf & " and (IdGruppoCoge = " & rrcd10.Fields("IdGruppoCoge").Value & " or IdGruppoCoge is null)"
                 sql = sql & vbCrLf & " and idsedecompetenza = " & rrcd10.Fields("idsedecompetenza").Value
                 sql = sql & vbCrLf & " and IdValuta = " & rrcd10.Fields("IdValuta").Value
                 sql = sql & vbCrLf & " and Idareabil = " & rrcd10.Fields("idareabil").Value
@@ -764,16 +765,16 @@ errori_asimmetrie:
                 sql = sql & vbCrLf & " and partitadoppia.idsedecompetenza =" & C_Sede
             Else
                 If Not IsNt(C_Stato) Then
-                    sql = sql & vbCrLf & " and exists ( SELECT      ID"
+                    sql = sql & vbCrLf & " and (exists ( SELECT      ID"
                     sql = sql & vbCrLf & " FROM         "
                     sql = sql & vbCrLf & " progettitermine "
                     sql = sql & vbCrLf & " where progettitermine.id = partitadoppia.idprogettorendiconto "
                     sql = sql & vbCrLf & " and progettitermine.idstato=" & C_Stato
                     sql = sql & vbCrLf & " )"
-                    ' In country mode this OR splits the WHERE clause, and AND binds tighter than
-                    ' OR. That is why the date range and closing-transaction test are repeated
-                    ' inside the second branch. Without them that branch would take postings of
-                    ' any date.
+                    ' The whole country filter is enclosed in parentheses, so this OR splits only
+                    ' the filter, and the account restriction after it applies to both branches.
+                    ' The date range and closing-transaction test repeated inside the second
+                    ' branch are kept from when the OR split the whole WHERE clause.
                     sql = sql & vbCrLf & " OR     ("
                     sql = sql & vbCrLf & " partitadoppia.DataTransazione BETWEEN "
                     sql = sql & StringaData(CDate(DataInizio1.Text))
@@ -795,7 +796,7 @@ errori_asimmetrie:
                     sql = sql & vbCrLf & " AND EXISTS"
                     sql = sql & vbCrLf & " (SELECT     idsede"
                     sql = sql & vbCrLf & "  From elencosedi"
-                    sql = sql & vbCrLf & "  WHERE      elencosedi.idsede = partitadoppia.idsedecompetenza AND elencosedi.idstato = " & C_Stato & ")"
+                    sql = sql & vbCrLf & "  WHERE      elencosedi.idsede = partitadoppia.idsedecompetenza AND elencosedi.idstato = " & C_Stato & "))"
                 End If
             End If
         End If
@@ -877,14 +878,13 @@ errori_asimmetrie:
                 sql = sql & vbCrLf & " and partitadoppia.idsedecompetenza =" & C_Sede
             Else
                 If Not IsNt(C_Stato) Then
-                    sql = sql & vbCrLf & " and exists ( SELECT      ID"
+                    sql = sql & vbCrLf & " and (exists ( SELECT      ID"
                     sql = sql & vbCrLf & " FROM         "
                     sql = sql & vbCrLf & " progettitermine "
                     sql = sql & vbCrLf & " where progettitermine.id = partitadoppia.idprogettorendiconto "
                     sql = sql & vbCrLf & " and progettitermine.idstato=" & C_Stato
                     sql = sql & vbCrLf & " )"
-                    ' Same OR split as in the first select; the repeated date and closing tests
-                    ' are needed for the same reason.
+                    ' Same enclosed OR as in the first select, repeated tests included.
                     sql = sql & vbCrLf & " OR     ("
                     sql = sql & vbCrLf & " partitadoppia.DataTransazione BETWEEN "
                     sql = sql & StringaData(CDate(DataInizio1.Text))
@@ -906,7 +906,7 @@ errori_asimmetrie:
                     sql = sql & vbCrLf & " AND EXISTS"
                     sql = sql & vbCrLf & " (SELECT     idsede"
                     sql = sql & vbCrLf & "  From elencosedi"
-                    sql = sql & vbCrLf & "  WHERE      elencosedi.idsede = partitadoppia.idsedecompetenza AND elencosedi.idstato = " & C_Stato & ")"
+                    sql = sql & vbCrLf & "  WHERE      elencosedi.idsede = partitadoppia.idsedecompetenza AND elencosedi.idstato = " & C_Stato & "))"
                 End If
             End If
         End If
@@ -989,14 +989,13 @@ errori_asimmetrie:
                 sql = sql & vbCrLf & " and partitadoppia.idsedecompetenza =" & C_Sede
             Else
                 If Not IsNt(C_Stato) Then
-                    sql = sql & vbCrLf & " and exists ( SELECT      ID"
+                    sql = sql & vbCrLf & " and (exists ( SELECT      ID"
                     sql = sql & vbCrLf & " FROM         "
                     sql = sql & vbCrLf & " progettitermine "
                     sql = sql & vbCrLf & " where progettitermine.id = partitadoppia.idprogettorendiconto "
                     sql = sql & vbCrLf & " and progettitermine.idstato=" & C_Stato
                     sql = sql & vbCrLf & " )"
-                    ' Same OR split as in the first select; the repeated date and closing tests
-                    ' are needed for the same reason.
+                    ' Same enclosed OR as in the first select, repeated tests included.
                     sql = sql & vbCrLf & " OR     ("
                     sql = sql & vbCrLf & " partitadoppia.DataTransazione BETWEEN "
                     sql = sql & StringaData(CDate(DataInizio1.Text))
@@ -1018,7 +1017,7 @@ errori_asimmetrie:
                     sql = sql & vbCrLf & " AND EXISTS"
                     sql = sql & vbCrLf & " (SELECT     idsede"
                     sql = sql & vbCrLf & "  From elencosedi"
-                    sql = sql & vbCrLf & "  WHERE      elencosedi.idsede = partitadoppia.idsedecompetenza AND elencosedi.idstato = " & C_Stato & ")"
+                    sql = sql & vbCrLf & "  WHERE      elencosedi.idsede = partitadoppia.idsedecompetenza AND elencosedi.idstato = " & C_Stato & "))"
                 End If
             End If
         End If
