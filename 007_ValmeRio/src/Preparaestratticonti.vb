@@ -39,7 +39,7 @@ Partial Friend Class PreparaEstratticonti
         End If
 
         sql3 = "select * from DateBilancio"
-        rrcd20.Open(sql3, cnn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+        rrcd20.Open(sql3, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
         If rrcd20.EOF Then
             rrcd20.AddNew()
@@ -82,6 +82,7 @@ Partial Friend Class PreparaEstratticonti
 
         ' Must run before DateStart is read, because it can move the start date in DataInizio0.
         Carica_Date_Bilancio()
+        If Not IsDate(DataInizio1.Text) Or Not IsDate(DataFine.Text) Then Me.Cursor = System.Windows.Forms.Cursors.Default : Exit Sub
 
         ' DateSerial on the parsed parts keeps only the date, so any time of day in the text is
         ' dropped.
@@ -111,6 +112,7 @@ Partial Friend Class PreparaEstratticonti
     End Sub
     Private Sub Command27_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command27.Click
         ElaboraFornitori()
+        If Not IsDate(DataInizio1.Text) Or Not IsDate(DataFine.Text) Then Exit Sub
         Me.Cursor = System.Windows.Forms.Cursors.AppStarting
         AccessReport(Percorso_db, "ContiSottocontiFornitori5", 2)
         Me.Cursor = System.Windows.Forms.Cursors.Default
@@ -133,6 +135,7 @@ Partial Friend Class PreparaEstratticonti
         Dim ContoFine As String
 
         Carica_Date_Bilancio()
+        If Not IsDate(DataInizio1.Text) Or Not IsDate(DataFine.Text) Then Me.Cursor = System.Windows.Forms.Cursors.Default : Exit Sub
         DateStart = DateSerial(Year(DataInizio0.Text), Month(DataInizio0.Text), Microsoft.VisualBasic.Day(DataInizio0.Text))
 
         Dim DateMid As Date = DateSerial(Year(DataInizio1.Text), Month(DataInizio1.Text), Microsoft.VisualBasic.Day(DataInizio1.Text))
@@ -155,6 +158,7 @@ Partial Friend Class PreparaEstratticonti
     Private Sub Command7_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command7.Click
 
         ElaboraFornitori()
+        If Not IsDate(DataInizio1.Text) Or Not IsDate(DataFine.Text) Then Exit Sub
         Me.Cursor = System.Windows.Forms.Cursors.AppStarting
         AccessReport(Percorso_db, "ContiSottocontiBaseSaldiFornitori5", 2)
         Me.Cursor = System.Windows.Forms.Cursors.Default
@@ -369,7 +373,7 @@ Partial Friend Class PreparaEstratticonti
 
         ' The end date may not be earlier than the intermediate date. The user is sent back to the
         ' end date box.
-        If CDate(DataFine.Text) < CDate(DataInizio1.Text) Then
+        If Not IsDate(DataFine.Text) OrElse CDate(DataFine.Text) < CDate(DataInizio1.Text) Then
             MsgBox(S_WrongDate())
             DataFine.Focus()
 
@@ -394,6 +398,7 @@ Partial Friend Class PreparaEstratticonti
         conta = DateSerial(Year(rrcd20.Fields!iddate.Value), Month(rrcd20.Fields!iddate.Value), Microsoft.VisualBasic.Day(rrcd20.Fields!iddate.Value) + 1)
         DataInizio0.Text = conta
         DataInizio1.Text = conta
+        Close_rrcd()
         ' The end date defaults to today.
         DataFine.Text = Today
 
@@ -419,6 +424,7 @@ L0:
         Me.Cursor = System.Windows.Forms.Cursors.AppStarting
 
         Carica_Date_Bilancio()
+        If Not IsDate(DataInizio1.Text) Or Not IsDate(DataFine.Text) Then Me.Cursor = System.Windows.Forms.Cursors.Default : Exit Sub
         DateStart = DateSerial(Year(DataInizio0.Text), Month(DataInizio0.Text), Microsoft.VisualBasic.Day(DataInizio0.Text))
 
         Dim DateMid As Date
@@ -446,6 +452,7 @@ L0:
         Me.Cursor = System.Windows.Forms.Cursors.AppStarting
 
         Carica_Date_Bilancio()
+        If Not IsDate(DataInizio1.Text) Or Not IsDate(DataFine.Text) Then Me.Cursor = System.Windows.Forms.Cursors.Default : Exit Sub
         DateStart = DateSerial(Year(DataInizio0.Text), Month(DataInizio0.Text), Microsoft.VisualBasic.Day(DataInizio0.Text))
 
         Dim DateMid As Date
