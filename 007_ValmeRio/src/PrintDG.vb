@@ -66,7 +66,7 @@ Public Class PrintDG
                 ' HasMorePages makes the document raise another PrintPage.
                 If y + h > e.MarginBounds.Bottom Then
                     e.HasMorePages = True
-                    r = r - 1
+                    i = i + 1
                     firstpage = True
                     Return
                 End If
@@ -76,6 +76,7 @@ Public Class PrintDG
             End While
 
             r = 0
+            i = 0
         End With
     End Sub
 
