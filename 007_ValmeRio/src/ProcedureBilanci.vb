@@ -291,12 +291,18 @@ errprinc:
         End If
         ' Keeps only projects that AreaBilProgetti lists under the chosen area. The subquery names
         ' its own table, so it does not depend on the joins in the FROM clause.
+        ' The joined AreaBilProgetti row is then limited to one per transaction: the chosen area,
+        ' or the lowest listed area when areas are not reported.
         If IsNt(VariabiliComuni.Id_Area) = False Then
             sql = sql & vbCrLf & " and exists ( Select idprogetto from AreaBilProgetti "
             sql = sql & vbCrLf & " where IdAreaBil =" & VariabiliComuni.Id_Area
             sql = sql & vbCrLf & " and  "
             sql = sql & vbCrLf & " P.idprogettorendiconto= AreaBilProgetti.idprogetto"
             sql = sql & vbCrLf & "  ) "
+            sql = sql & vbCrLf & " and AreaBilProgetti.IdAreaBil =" & VariabiliComuni.Id_Area
+        ElseIf AreaBil = False Then
+            sql = sql & vbCrLf & " and (AreaBilProgetti.IdAreaBil IS NULL OR AreaBilProgetti.IdAreaBil = "
+            sql = sql & vbCrLf & " (Select Min(A2.IdAreaBil) from AreaBilProgetti A2 where A2.Idprogetto = P.idprogettorendiconto))"
         End If
         ' A row passes when either its competence sede or its administrative sede belongs to the
         ' chosen state.
@@ -342,9 +348,9 @@ errprinc:
             sql = sql & vbCrLf & ", V.Descrizione "
             sql = sql & vbCrLf & ", P.idValuta "
         End If
-        ' The area column is grouped only when no Id_Area filter is active and AreaBil is True.
+        ' The area column is grouped whenever AreaBil is True.
         ' The SELECT adds AreaBilProgetti.IdAreaBil whenever AreaBil is True.
-        If IsNt(VariabiliComuni.Id_Area) = False Then
+        If IsNt(VariabiliComuni.Id_Area) = False And AreaBil = False Then
         Else
             If AreaBil = True Then
                 sql = sql & vbCrLf & ", AreaBilProgetti.IdAreaBil "
@@ -459,14 +465,14 @@ errprinc:
         sql = sql & vbCrLf & "       LEFT Join GruppiCogeRiclCee ON gruppicoge.IdGruppi = GruppiCogeRiclCee.IdCodice AND"
         sql = sql & vbCrLf & "       GruppiCoge.IDMacro = GruppiCogeRiclCee.IDMacroContiCoge"
         ' This is the complement of the first pass's project test. It covers mastro 1 and 4 rows
-        ' on project 10000001 exactly, plus any account listed in AreaBilOng under area 4 or 5
-        ' whatever its mastro. Its areas come from AreeBilanci through AreaBilOng, not from
+        ' on project 10000001 exactly, plus any mastro 1 or 4 account listed in AreaBilOng under
+        ' area 4 or 5. Its areas come from AreeBilanci through AreaBilOng, not from
         ' AreaBilProgetti.
         sql = sql & vbCrLf & " WHERE "
         sql = sql & vbCrLf & " ( "
         sql = sql & vbCrLf & " ((conti.idmastro = 1 or conti.idmastro = 4) and  "
         sql = sql & vbCrLf & " (P.idprogettorendiconto = 10000001) ) "
-        sql = sql & vbCrLf & " Or ( EXISTS"
+        sql = sql & vbCrLf & " Or ( (conti.idmastro = 1 or conti.idmastro = 4) and EXISTS"
         sql = sql & vbCrLf & " (    SELECT  idconto FROM  AreaBilOng ABO "
         sql = sql & vbCrLf & "      WHERE"
         sql = sql & vbCrLf & "      ABO.idconto = P.IdConto"
@@ -1255,9 +1261,9 @@ errprinc:
             If IsNt(C_Coord) = False Then
                 sql = sql & vbCrLf & ", " & C_Coord & " as idSedeCompetenza"
             Else
+                sql = sql & vbCrLf & ", 0"
             End If
         End If
-        sql = sql & vbCrLf & ", 0"
         If IsNt(C_Donor) = False Then
             sql = sql & vbCrLf & ", '" & C_Donor & "' as Donor"
         Else
@@ -1334,7 +1340,7 @@ errprinc:
         F_AreaBilProg = F_AreaBilProg & vbCrLf & "        INNER JOIN " & NomeContabilità & " P ON conti.IdConto = P.IDConto "
         F_AreaBilProg = F_AreaBilProg & vbCrLf & "        LEFT JOIN progetti ON progetti.id =  P.IDprogettorendiconto  "
         ' Each AreaBilProgetti row for the project repeats the transaction in the join. The sums
-        ' therefore count it once per listed area.
+        ' therefore count it once per listed area, unless the caller's WHERE keeps a single area row.
         F_AreaBilProg = F_AreaBilProg & vbCrLf & "        LEFT JOIN  AreaBilProgetti "
         F_AreaBilProg = F_AreaBilProg & vbCrLf & "        ON P.idprogettorendiconto = AreaBilProgetti.Idprogetto"
         F_AreaBilProg = F_AreaBilProg & vbCrLf & "        LEFT JOIN  AreeBilanci ON AreaBilProgetti.IdAreaBil = AreeBilanci.IdAreaBil "
