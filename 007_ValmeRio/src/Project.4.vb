@@ -291,7 +291,7 @@ Partial Friend Class Project
 				If DatoControllato Then
 					Iddateend.Text = DataTesto
 					' An end date before the start date sends the cursor back to the start date.
-					If CDate(Iddatestart.Text) > CDate(Iddateend.Text) Then
+					If IsNothing.IsNt(Iddatestart.Text) OrElse CDate(Iddatestart.Text) > CDate(Iddateend.Text) Then
 						
 						Iddatestart.Focus()
 					Else
@@ -435,9 +435,9 @@ Partial Friend Class Project
 				End If
 			Else
 				If Not rrcd1.EOF Then
-					' For an existing project its own row matches once, so only more than one
-					' match is a duplicate.
-					If rrcd1.RecordCount > 1 Then
+					' For an existing project its own row may match once, so more than one
+					' match, or a single match on another project, is a duplicate.
+					If rrcd1.RecordCount > 1 Or rrcd1.Fields("id").Value <> Id_Progetto Then
 						MsgBox(S_WarnNrContrattoProgetto())
 						Number.Focus()
 					End If
