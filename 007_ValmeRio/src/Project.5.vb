@@ -50,7 +50,7 @@ Partial Friend Class Project
                 ' Text that is not numeric keeps focus here. The other shares are still filled in
                 ' and the totals recomputed before the user retypes.
                 If IsNothing.IsNt(QuotaTerzi.Text) Then QuotaTerzi.Text = "0,00"
-                If IsNothing.IsNt(QuotaOng.Text) Then QuotaOng.Text = "0,00"
+                If Not IsNumeric(QuotaOng.Text) Then QuotaOng.Text = "0,00"
                 If IsNothing.IsNt(QuotaVal.Text) Then QuotaVal.Text = "0,00"
                 QuoteTotali.Text = FormatNumber(CDbl(QuotaOng.Text) + 0 + (CDbl(QuotaVal.Text) + 0) + (CDbl(QuotaTerzi.Text) + 0), 2)
                 QuotaDonor.Text = FormatNumber(100 - ((CDbl(QuotaOng.Text) + 0 + (CDbl(QuotaTerzi.Text) + 0)) + (CDbl(QuotaVal.Text) + 0)), 2)
@@ -103,7 +103,7 @@ Partial Friend Class Project
 
             Else
 
-                If IsNothing.IsNt(QuotaTerzi.Text) Then QuotaTerzi.Text = "0,00"
+                If Not IsNumeric(QuotaTerzi.Text) Then QuotaTerzi.Text = "0,00"
                 If IsNothing.IsNt(QuotaOng.Text) Then QuotaOng.Text = "0,00"
                 If IsNothing.IsNt(QuotaVal.Text) Then QuotaVal.Text = "0,00"
                 QuoteTotali.Text = FormatNumber(CDbl(QuotaOng.Text) + 0 + (CDbl(QuotaVal.Text) + 0) + (CDbl(QuotaTerzi.Text) + 0), 2)
@@ -160,7 +160,7 @@ Partial Friend Class Project
 
                 If IsNothing.IsNt(QuotaTerzi.Text) Then QuotaTerzi.Text = "0,00"
                 If IsNothing.IsNt(QuotaOng.Text) Then QuotaOng.Text = "0,00"
-                If IsNothing.IsNt(QuotaVal.Text) Then QuotaVal.Text = "0,00"
+                If Not IsNumeric(QuotaVal.Text) Then QuotaVal.Text = "0,00"
                 QuoteTotali.Text = FormatNumber(CDbl(QuotaOng.Text) + 0 + (CDbl(QuotaVal.Text) + 0) + (CDbl(QuotaTerzi.Text) + 0), 2)
                 QuotaDonor.Text = FormatNumber(100 - ((CDbl(QuotaOng.Text) + 0 + (CDbl(QuotaTerzi.Text) + 0)) + (CDbl(QuotaVal.Text) + 0)), 2)
                 QuotaVal.Focus()
