@@ -15,10 +15,10 @@ Partial Class Project
 
         NomeFuturo = Description.Text
         CambiaNome = False
-        ' A missing area leaves here before Errore is reset, with no message, so Errore keeps
-        ' whatever value it had before.
+        ' A missing area leaves here with no message and sets Errore to True.
         If IsNt(C_Area) Then
             DcAreaBil.Focus()
+            ApriDbSede.Errore = True
             Exit Sub
         End If
 
@@ -110,6 +110,7 @@ Partial Class Project
                                                                     If QuoteTotali.Text > 100 Then
                                                                         QuotaOng.Focus()
                                                                         MsgBox(S_WarnWrongPercent())
+                                                                        ApriDbSede.Errore = True
                                                                         Exit Sub
                                                                     End If
                                                                 End If
@@ -144,6 +145,8 @@ Partial Class Project
                                                                         If MsgBox(S_AskEsisteSostituisco(), MsgBoxStyle.YesNo + MsgBoxStyle.Question) = MsgBoxResult.No Then
                                                                             MsgBox(S_InfoNonSalvo())
                                                                             Number.Focus()
+                                                                            Cursor = Cursors.Default
+                                                                            ApriDbSede.Errore = True
                                                                             Exit Sub
                                                                         End If
                                                                     Else
@@ -236,8 +239,9 @@ Partial Class Project
                                                                             Else
                                                                                 C_Quale = 5
                                                                             End If
+                                                                        Else
+                                                                            C_Quale = 3
                                                                         End If
-                                                                        C_Quale = 3
                                                                     End If
                                                                 End If
                                                                 Call Carica_Progetto()
