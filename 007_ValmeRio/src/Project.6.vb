@@ -122,6 +122,7 @@ Partial Class Project
                                                                 ' are equal and the rename block below is skipped.
                                                                 If IsNt(Id_Progetto) Then
                                                                     SalvataggioNew()
+                                                                    If ApriDbSede.Errore Then Exit Sub
                                                                     NomeOld = F_TabBudget(Id_Progetto)
                                                                     NomeFuturo = F_TabBudget(Id_Progetto)
                                                                     Cursor = Cursors.WaitCursor

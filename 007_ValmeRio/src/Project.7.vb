@@ -134,6 +134,7 @@ Partial Friend Class Project
             If CDbl(QuoteTotali.Text) > 100 Then
                 QuotaOng.Focus()
                 MsgBox(S_WarnWrongPercent)
+                Errore = True
                 Exit Sub
             End If
 
@@ -161,6 +162,7 @@ Partial Friend Class Project
         ' Id_Progetto is then read back so that later rows use this same key.
         rrcd1.Fields("id").Value = F_MaxIdProgetto() + 1
 
+        Dim IdPrec As Object = Id_Progetto
         Id_Progetto = rrcd1.Fields("id").Value
 
         Dim dataV As Date, TitoloTmp As String
@@ -233,7 +235,16 @@ Partial Friend Class Project
         rrcd1.Fields("IdWhat").Value = C_Quale
 
 
+        Err.Clear()
         rrcd1.Update()
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            rrcd1.CancelUpdate()
+            rrcd1.Close()
+            Id_Progetto = IdPrec
+            Errore = True
+            Exit Sub
+        End If
 
         rrcd1.Close()
         If Not IsNothing.IsNt((Id_Progetto)) Then
@@ -351,7 +362,7 @@ L1:
         If IsDate(Iddateend.Text) = False Then MsgBox(S_WrongData) : Iddateend.Focus() : Exit Sub
 
         If IsNothing.IsNt(Report.Text) Or Not IsNumeric(Report.Text) Then MsgBox(S_WrongData) : Report.Focus() : Exit Sub
-        If CheckBox2.CheckState = System.Windows.Forms.CheckState.Checked And Not IsNothing.IsNt(Data0.Text) Then
+        If CheckBox2.CheckState = System.Windows.Forms.CheckState.Checked And IsDate(Data0.Text) Then
             If CDate(Data0.Text) > CDate(IdDateProroga.Text) Then
                 MsgBox(S_WrongData)
                 Exit Sub
@@ -364,6 +375,7 @@ L1:
         If IsNothing.IsNt((Id_Progetto)) Then
             If MsgBox(S_Salvo, MsgBoxStyle.Question + MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                 SalvataggioNew()
+                If Errore Then Exit Sub
                 GestisciDataInizio()
                 Me.Cursor = System.Windows.Forms.Cursors.Default
             Else
