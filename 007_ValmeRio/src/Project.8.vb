@@ -26,10 +26,14 @@ Partial Friend Class Project
                 .Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
                 If Not CheckBox2.Checked Then
                     If .EOF Then
+                        If Not IsDate(IdDateProroga.Text) Then
+                            .Close()
+                            Exit Sub
+                        End If
                         Dim D As Date
                         Dim Flag As Boolean = False
-                        ' Data0 and IdDateProroga text are converted to dates here before On Error
-                        ' is set, so a bad value is not caught by errore1.
+                        ' Data0 and IdDateProroga are checked as dates above, as errore1 is not set
+                        ' yet here.
                         D = Data0.Text
                         ' A start date already past the extension deadline is replaced by the
                         ' deadline itself.
@@ -60,6 +64,10 @@ Partial Friend Class Project
                         ' Twelve rows means the series is complete. With more than twelve, the For
                         ' loop below runs zero times.
                         If Not .RecordCount = 12 Then
+                            If Not IsDate(IdDateProroga.Text) Then
+                                .Close()
+                                Exit Sub
+                            End If
                             Dim B As Integer
                             Dim D As Date
                             Dim Flag As Boolean = False
@@ -291,6 +299,7 @@ errore1:
             C_IdData = DataGrid3.Rows(DataGrid3.CurrentRow.Index).Cells("IdAutonumber").Value
             sql = "Delete from datereport where idautonumber = " & C_IdData
             cn.Execute(sql)
+            C_IdData = 0
             RidimensionaDateInterim()
             Data0.Focus()
         End If
