@@ -9,6 +9,12 @@ Partial Friend Class Project
         Dim nRec As Double
         Dim i As Double
         If IsNt(Id_Progetto) Then Exit Sub
+        ' A blank GiorniFR counts as no days, as the save leaves it; other text that is not a
+        ' number leaves the deadlines unwritten.
+        If Not IsDate(IdDateProroga.Text) Or (Not IsNt(GiorniFR.Text) And Not IsNumeric(GiorniFR.Text)) Or Not IsNumeric(Giorni.Text) Then
+            MsgBox(S_WrongData())
+            Exit Sub
+        End If
         ' Any failing statement resumes at the next line, so a failed Open or conversion does not
         ' stop the remaining blocks from running.
         On Error GoTo usc_Scadenze
