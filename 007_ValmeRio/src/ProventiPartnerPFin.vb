@@ -73,6 +73,7 @@ Partial Friend Class ProventiPartnerPFin
             IsNt(C_Conto) Or IsNt(C_tipocontributo) Or
             IsNt(Descrizione.Text) Or IsNt(Anno.Text) Or IsNt(Importo.Text) Then Exit Sub
 
+        Close_rrcd()
         sql = "Select * from  ProventiPartners "
         ' With an entry loaded, C_Autonumber is set and that row is edited in place. Otherwise the
         ' table is opened only to append a new row.
@@ -177,6 +178,7 @@ Partial Friend Class ProventiPartnerPFin
         C_Autonumber = 0
         C_Conto = 0
         C_tipocontributo = 0
+        DcTipoContributo.Text = ""
         Descrizione.Text = ""
         Importo.Text = ""
         DcValuta.Text = ""
@@ -278,8 +280,11 @@ Partial Friend Class ProventiPartnerPFin
         End If
     End Sub
     Private Sub Command1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command1.Click
+        ' When a required field is unset nothing is saved and the input stays on screen.
+        If IsNt(C_SedeCompetenza) Or IsNt(C_Valuta) Or
+            IsNt(C_Conto) Or IsNt(C_tipocontributo) Or
+            IsNt(Descrizione.Text) Or IsNt(Anno.Text) Or IsNt(Importo.Text) Then Exit Sub
         Salvataggio()
-        ' Azzera runs whether or not Salvataggio saved anything.
         Azzera()
     End Sub
     Private Sub DcProgetto_SelectionChangeCommitted(ByVal sender As Object, ByVal e As EventArgs) Handles DcProgetto.SelectionChangeCommitted
@@ -355,9 +360,8 @@ l0:
     End Sub
     Private Sub DcTipoContributo_KeyPress(ByVal eventSender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DcTipoContributo.KeyPress
         If Asc(e.KeyChar) = 13 Or Asc(e.KeyChar) = 9 Then   'INVIO
-
+            ComboSede.Focus()
         End If
-        ComboSede.Focus()
     End Sub
     Private Sub DcValuta_SelectionChangeCommitted(ByVal sender As Object, ByVal e As EventArgs) Handles DcValuta.SelectionChangeCommitted
         If DcValuta.SelectedValue Is Nothing Then Return
