@@ -449,6 +449,7 @@ E_F:
         sql = sql & vbCrLf & " [FornitoriDecrementi] decimal(18,2) not NULL default 0,"
         sql = sql & vbCrLf & " [FornitoriSaldo] decimal(18,2) not NULL default 0"
         sql = sql & vbCrLf & " )"
+        cn.Execute(sql)
 
 
         sql = "drop view PreparaStampaTabBudgetsMae"
