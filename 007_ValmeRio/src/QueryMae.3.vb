@@ -11,6 +11,7 @@ Partial Module QueryMae
         End If
         sql = "drop view PreparaStampaTabBudgetsMae"
         cn.Execute(sql)
+        On Error GoTo 0
 
 
         ' The view has a fixed name, so each call replaces the one view for every reader of this
