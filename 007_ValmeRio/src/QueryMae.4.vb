@@ -370,13 +370,12 @@ L0:
 
         sql = sql & vbCrLf & ")"
 
-        ' From here on, an error jumps back to L0. That reruns the whole procedure, including
-        ' recreating the table and dropping the view.
-        On Error GoTo L0
+        ' From here on, an error is no longer ignored and is raised to the caller.
+        On Error GoTo 0
         cn.Execute(sql)
 
-        ' Runs only after CREATE VIEW succeeded, since any error on that statement goes back to
-        ' L0.
+        ' Runs only after CREATE VIEW succeeded, since any error on that statement is raised to
+        ' the caller.
         Call CreaTabellaStampaUn()
         Call InserisciInTabellaUn(N_Interim, DateArray, Option5)
 
