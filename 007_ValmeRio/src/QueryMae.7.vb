@@ -683,10 +683,15 @@ L1:
 L2:
         ' Shows the error number and description in a message box.
         MsgBox(Err().Number & "  " & Err().Description & " Riprovo!!!")
-        ' For this error number, control restarts at L0 and opens rrcd0 again with whatever sql
-        ' holds at that moment. The bar setup and the sql assignments above L0 are not repeated.
+        ' For this error number, control restarts at L0 and opens rrcd0 again. When rrcd0 is
+        ' closed, sql is first set back to the source query; otherwise it keeps what it holds.
+        ' The bar setup above L0 is not repeated.
         ' Any other error continues with the statement after the one that failed.
         If Err().Number = -2147217871 Then
+            If rrcd0.State = ObjectStateEnum.adStateClosed Then
+                sql = " SELECT "
+                sql = sql & vbCrLf & " * FROM PreparaStampaBudgetmae "
+            End If
             Resume L0
         End If
         Resume Next
