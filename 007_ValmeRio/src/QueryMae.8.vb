@@ -257,12 +257,12 @@ Partial Module QueryMae
                 posizione_attuale = 0
                 If IsLd("gestione_budgettabun") Then
                 ElseIf IsLd("Gestione_BudgetReportAndSAL") Then
-                    ' This step divides by rows times N_Interim, while each row advances the bar
-                    ' by one step. Example: Maximum 10000, 200 rows and N_Interim 4 give 12.5 per
-                    ' row, so the pass ends at 2500.
-                    Passi = Gestione_BudgetReportAndSAL.ProgressBar1.Maximum / (rrcd1.RecordCount * N_Interim)
+                    ' This step divides by the row count, and each row advances the bar by one
+                    ' step. Example: Maximum 10000 and 200 rows give 50 per row, so the pass ends
+                    ' at 10000.
+                    Passi = Gestione_BudgetReportAndSAL.ProgressBar1.Maximum / rrcd1.RecordCount
                 ElseIf IsLd("Gestione_BudgetReportAndSALExtra") Then
-                    Passi = Gestione_BudgetReportAndSALExtra.ProgressBar1.Maximum / (rrcd1.RecordCount * N_Interim)
+                    Passi = Gestione_BudgetReportAndSALExtra.ProgressBar1.Maximum / rrcd1.RecordCount
                 Else
                     Passi = 10000 / rrcd1.RecordCount
                 End If
@@ -552,6 +552,15 @@ Partial Module QueryMae
                 .Fields("BudgetImpegnato1").Value = rrcd0.Fields("BudgetImpegnato1").Value
                 .Fields("BudgetImpegnato2").Value = rrcd0.Fields("BudgetImpegnato2").Value
                 .Fields("BudgetImpegnato3").Value = rrcd0.Fields("BudgetImpegnato3").Value
+                .Fields("BudgetImpegnato4").Value = rrcd0.Fields("BudgetImpegnato4").Value
+                .Fields("BudgetImpegnato5").Value = rrcd0.Fields("BudgetImpegnato5").Value
+                .Fields("BudgetImpegnato6").Value = rrcd0.Fields("BudgetImpegnato6").Value
+                .Fields("BudgetImpegnato7").Value = rrcd0.Fields("BudgetImpegnato7").Value
+                .Fields("BudgetImpegnato8").Value = rrcd0.Fields("BudgetImpegnato8").Value
+                .Fields("BudgetImpegnato9").Value = rrcd0.Fields("BudgetImpegnato9").Value
+                .Fields("BudgetImpegnato10").Value = rrcd0.Fields("BudgetImpegnato10").Value
+                .Fields("BudgetImpegnato11").Value = rrcd0.Fields("BudgetImpegnato11").Value
+                .Fields("BudgetImpegnato12").Value = rrcd0.Fields("BudgetImpegnato12").Value
 
 
                 .Update()
