@@ -209,8 +209,9 @@ Chiudi:
         cn.Execute(sql)
         Exit Sub
 Chiudi:
-        ' Unlike the per-workstation routine, a failing CREATE shows no message and the routine
-        ' returns silently.
+        ' As in the per-workstation routine, a failing CREATE shows a message and the routine
+        ' then returns.
+        MsgBox(Err.Description)
         Resume Next
     End Sub
 
