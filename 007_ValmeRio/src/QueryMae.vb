@@ -58,7 +58,7 @@ Partial Module QueryMae
         StringaLocoMae = StringaLocoMae & "EXISTS"
         StringaLocoMae = StringaLocoMae & " ("
         StringaLocoMae = StringaLocoMae & "SELECT  numerotransazione FROM  " & NomeContabilità & " AS C "
-        StringaLocoMae = StringaLocoMae & " INNER JOIN conti ON " & NomeContabilità & ".IDConto = conti.IdConto"
+        StringaLocoMae = StringaLocoMae & " INNER JOIN conti ON C.IDConto = conti.IdConto"
         StringaLocoMae = StringaLocoMae & " left JOIN contatti "
         StringaLocoMae = StringaLocoMae & " ON C.IDcontatto = contatti.IDcontatto"
         StringaLocoMae = StringaLocoMae & " where "
@@ -136,7 +136,7 @@ Partial Module QueryMae
         sql = sql & vbCrLf & " " & NomeContabilità & ".idsede "
         ' The column list ends without a FROM. The appended text must supply FROM and WHERE, or
         ' CREATE fails silently.
-        sql = sql & StringaSpeseNonValorizzate(DataInizio, DataFine, DataInizioR, DataFineR, Option5)
+        sql = sql & StringaSpeseCashMae(DataInizio, DataFine, DataInizioR, DataFineR, Option5)
 
         ' A failed CREATE is swallowed. Resume Next goes on to Exit Sub, so the caller is not told
         ' and the old view is already gone.
