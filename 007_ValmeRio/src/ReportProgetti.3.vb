@@ -33,7 +33,7 @@ Partial Friend Class ReportProgetti
 		Call creaindecModSpeseSingleProject()
 
 		Me.Cursor = System.Windows.Forms.Cursors.AppStarting
-		' Errors from here on are skipped, so if the drop below raises because the view is absent,
+		' Errors up to the create are skipped, so if the drop below raises because the view is absent,
 		' the create still runs.
 		On Error Resume Next
 
@@ -108,11 +108,16 @@ Partial Friend Class ReportProgetti
         ' Rows are grouped by report account, then ordered by date and reference within each
         ' account.
         sql = sql & vbCrLf & " ORDER BY Conti.ContoReport, " & NomeContabilità & ".DataReport, " & NomeContabilità & ".Ref_Nr"
-        EseguiSqlComm(sql)
+        On Error GoTo ErrHandler
+        cn.Execute(sql)
         If Esiste = False Then RefreshLinks()
         Me.Cursor = System.Windows.Forms.Cursors.AppStarting
         AccessReport(Percorso_db, "DetailForDonorNoValuta", 2)
         Me.Cursor = System.Windows.Forms.Cursors.Default
+        Exit Sub
+ErrHandler:
+        MsgBox(Err.Description)
+        Resume Next
 	End Sub
 
 	''' <summary>
@@ -153,6 +158,10 @@ Partial Friend Class ReportProgetti
             DCInterim.Focus()
             Exit Sub
         End If
+        If IsDate(Datainiziotrans.Text) = False Then
+            Datainiziotrans.Focus()
+            Exit Sub
+        End If
         If IsNothing.IsNt(DataInizio) Or IsNothing.IsNt(DataFine) Or IsNothing.IsNt(Id_Progetto) Then
             MsgBox(S_NonCompleto)
             DataCombo3.Focus()
@@ -175,20 +184,20 @@ Partial Friend Class ReportProgetti
 
 		Me.Cursor = System.Windows.Forms.Cursors.AppStarting
 		Me.Cursor = System.Windows.Forms.Cursors.AppStarting
+        ' Colonne is recomputed before it is read into N_Interim. It holds the whole years between
+        ' the two dates: 800 days / 365 = 2.19, and Int gives 2. Int rounds down, so a span of
+        ' -100 days gives -1.
+        Colonne.Text = Int(DateDiff(DateInterval.Day, CDate(Datainiziotrans.Text), CDate(DCInterim.Text)) / 365)
         ' Under Option Strict Off the text is converted implicitly. Non-numeric text throws here,
         ' as no error handler is active in this method.
         N_Interim = Colonne.Text
         Application.DoEvents()
         If IsNothing.IsNt(StringaNome) Then
+            Me.Cursor = System.Windows.Forms.Cursors.Default
             Exit Sub
         End If
         StampaBudgetSpeseYear(StringaNome, Revisions.Text, N_Interim, ArrDate, DataFine, MeseAnnoFiscale.Text, DataInizio)
         Close_rrcd()
-        ' Colonne is recomputed after the print, so the value read into N_Interim above comes from
-        ' the previous click. It holds the whole years between the two dates: 800 days / 365 =
-        ' 2.19, and Int gives 2. Int rounds down, so a span of -100 days gives -1. CDate throws if
-        ' either box does not hold a date.
-        Colonne.Text = Int(DateDiff(DateInterval.Day, CDate(Datainiziotrans.Text), CDate(DCInterim.Text)) / 365)
         RefreshLinks()
         ' Exho() chooses between the two report families: True uses the plain names, False the
         ' names ending in NoE.
@@ -372,7 +381,7 @@ Partial Friend Class ReportProgetti
         ' Next continues with the following statement, so one failing report does not stop the
         ' others from opening or the cursor from being reset.
         On Error GoTo ErrHandler
-        EseguiSqlComm(sql)
+        cn.Execute(sql)
         Esiste = False 'per forzare il rifacimwnto del COLLEGA TABELLE LINKED
         If Esiste = False Then RefreshLinks()
         AccessReport(Percorso_db, "DetailForDonerTotalexpenses", 2)
