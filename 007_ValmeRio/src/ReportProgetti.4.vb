@@ -26,7 +26,7 @@ Partial Friend Class ReportProgetti
 		Me.Cursor = System.Windows.Forms.Cursors.AppStarting
 		
 		' From here on errors are ignored, so dropping a view that does not exist yet does not
-		' stop the create that follows. A failing create is silent too.
+		' stop the create that follows. A failing create is reported and stops the report.
 		On Error Resume Next
         Esiste = False
         ' This records whether the view existed before the drop. The grand-total button uses it to
@@ -34,6 +34,7 @@ Partial Friend Class ReportProgetti
         Esiste = TrovaVIEW("dettaglispese")
 		sql = "drop view dettaglispese  "
 		EseguiSqlComm(sql)
+        Err.Clear()
         sql = "create view dettaglispese as "
         sql = sql & vbCrLf & " SELECT top 100 percent"
         sql = sql & StringaData(DataInizio) & " as DataInizio, "
@@ -96,7 +97,12 @@ Partial Friend Class ReportProgetti
         sql = sql & vbCrLf & " b.idconto = " & Id_contoChiusuraE()
         sql = sql & vbCrLf & " )))  "
         sql = sql & vbCrLf & " ORDER BY Conti.ContoReport, " & NomeContabilità & ".DataReport, " & NomeContabilità & ".Ref_Nr"
-        EseguiSqlComm(sql)
+        cn.Execute(sql)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Me.Cursor = System.Windows.Forms.Cursors.Default
+            Exit Sub
+        End If
         RefreshLinks()
         Me.Cursor = System.Windows.Forms.Cursors.AppStarting
         ' The report choice must follow the same ledger test as the view, because only the Extra
@@ -135,6 +141,7 @@ Partial Friend Class ReportProgetti
         Esiste = TrovaVIEW("dettaglispese")
 		sql = "drop view dettaglispese  "
 		EseguiSqlComm(sql)
+        Err.Clear()
         ' This view has no DValuta, TassoCambio, idTransazione or Extra columns. Whichever button
         ' ran last decides the shape of dettaglispese that the reports see.
         sql = "create view dettaglispese as "
@@ -184,7 +191,12 @@ Partial Friend Class ReportProgetti
         sql = sql & vbCrLf & " b.idconto = " & Id_contoChiusuraE()
         sql = sql & vbCrLf & " )))  "
         sql = sql & vbCrLf & " ORDER BY Conti.ContoReport, " & NomeContabilità & ".DataReport, " & NomeContabilità & ".Ref_Nr"
-        EseguiSqlComm(sql)
+        cn.Execute(sql)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Me.Cursor = System.Windows.Forms.Cursors.Default
+            Exit Sub
+        End If
         Me.Cursor = System.Windows.Forms.Cursors.AppStarting
         ' Links are refreshed only when the view was new before this run. Unlike the detail
         ' button, an existing view is not relinked.
@@ -240,8 +252,8 @@ Partial Friend Class ReportProgetti
 		' A non-numeric Colonne or Revisions raises an error, which the handler turns into a
 		' message box.
 		N_Interim = CInt(Colonne.Text)
-		' Leaving here skips the cursor reset at Exit_Renamed.
-		If IsNt(StringaNome) Then Exit Sub
+		' Leaving here goes through the cursor reset at Exit_Renamed.
+		If IsNt(StringaNome) Then GoTo Exit_Renamed
         StampaBudgetPeriodiMAE(StringaNome, CInt(Revisions.Text), N_Interim, ArrDate, DataFine)
 		Close_rrcd()
 		RefreshLinks()
@@ -436,10 +448,11 @@ ErrHandler:
 		Me.Cursor = System.Windows.Forms.Cursors.AppStarting
 		
 		Me.Cursor = System.Windows.Forms.Cursors.AppStarting
-		' Here CInt has no error handler, so a non-numeric Colonne or Revisions raises out of this
-		' click handler.
+		' A non-numeric Colonne or Revisions raises an error, which the handler turns into a
+		' message box.
+		On Error GoTo ErrHandler
 		N_Interim = CInt(Colonne.Text)
-		If IsNt(StringaNome) Then Exit Sub
+		If IsNt(StringaNome) Then GoTo Exit_Renamed
 		
 		StampaBudgetSpese(StringaNome, CInt(Revisions.Text), N_Interim, ArrDate, DataFine, DataInizio)
 		' The report is opened only after these calls, so it reads what StampaBudgetSpese wrote.
@@ -510,6 +523,12 @@ ErrHandler:
 		AccessReport(Percorso_db, Report, 2)
 		Me.Cursor = System.Windows.Forms.Cursors.Default
 		
+Exit_Renamed: 
 		Me.Cursor = System.Windows.Forms.Cursors.Default
+		Exit Sub
+		
+ErrHandler: 
+        MsgBox(Err.Description)
+		Resume Exit_Renamed
 	End Sub
 End Class
