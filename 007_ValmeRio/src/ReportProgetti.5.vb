@@ -44,6 +44,12 @@ Partial Friend Class ReportProgetti
             Exit Sub
         End If
 
+        If Not IsNumeric(Revisions.Text) Then
+            MsgBox(S_NonCompleto)
+            Revisions.Focus()
+            Exit Sub
+        End If
+
         Cursor = System.Windows.Forms.Cursors.AppStarting
 
         ' Id_periodo is the period number that ControllaInterim worked out.
@@ -209,11 +215,12 @@ Partial Friend Class ReportProgetti
             N_revisione = Seleziona_revisione(Id_Progetto)
             Revisions.Text = CStr(N_revisione)
             StringaNome = Nome_TabellaBudgetRaggr(Id_Progetto)
+            If IsNothing.IsNt(StringaNome) Then StringaNome = NomeTabellaBudget
         Else
             MsgBox(S_NoBudget)
             'se non c'è il budget raggruppato si suppone che l'utente voglia la vista normale.
+            StringaNome = NomeTabellaBudget
         End If
-        StringaNome = NomeTabellaBudget
         ' The project's report currency is used only when no currency has been chosen yet. A
         ' choice made in DataCombo3 is kept.
         If IsNothing.IsNt(Id_Valuta) Then
