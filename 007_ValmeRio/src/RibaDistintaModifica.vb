@@ -9,7 +9,7 @@ Friend Class RibaDistintaModifica
 	Dim PosStart1 As Integer
     Dim C_Sede As Short
     Private Sub Ridimensiona()
-        On Error Resume Next
+        On Error GoTo ERR_Ridimensiona
         sql = "Select "
         sql = sql & vbNewLine & " NumeroDistinta,"
         sql = sql & vbNewLine & " DataDistinta,"
@@ -91,6 +91,10 @@ Friend Class RibaDistintaModifica
             DataGrid1.Rows(0).Selected = False
             DataGrid1.Rows(PosDgv1).Selected = True
         End If
+        Exit Sub
+ERR_Ridimensiona:
+        MsgBox(Err.Description)
+        Cs_close(cs, Command)
     End Sub
     Private Sub Command1_Click(eventSender As Object, eventArgs As EventArgs) Handles Command1.Click
         ' Both values come from a double-clicked row. Without them the statements below would
@@ -123,6 +127,9 @@ Friend Class RibaDistintaModifica
         sql = sql & vbNewLine & " where "
         sql = sql & vbNewLine & " NumeroDistinta = " & Id_Distinta
         EseguiSqlComm(sql)
+        Id_Distinta = 0
+        Command1.Enabled = False
+        Command2.Enabled = False
         On Error Resume Next
         ' The scroll position and the row are saved before the reload so the list reopens at the
         ' same place.
