@@ -492,6 +492,7 @@ Partial Friend Class RibaEmissione
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
 
         If KeyAscii = 13 Or KeyAscii = 9 Then
+            On Error Resume Next
             Err.Clear()
             If Not IsNt(ImportoEmissione.Text) Then
                 ImportoConVirgola = ImportoEmissione.Text
