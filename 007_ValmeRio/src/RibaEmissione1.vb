@@ -105,7 +105,7 @@ Friend Class RibaEmissione1
 		
 		' DateSerial rolls Day + 1 past the end of the month into the next month.
 		DataComodo = DateSerial(Year(Data.Text), Month(Data.Text), Day(Data.Text) + 1)
-		' One receipt is made per customer and due date from the rows flagged emetti = 1. The
+		' One receipt is made per customer and due date from the unpresented rows flagged emetti = 1. The
 		' query sums their amounts, takes the highest invoice number and dates, and drops groups
 		' whose total is not positive. The ordering by due date and then customer fixes the
 		' receipt numbering.
@@ -120,7 +120,7 @@ Friend Class RibaEmissione1
 		sql = sql & vbCrLf & " From "
 		sql = sql & vbCrLf & " ClientiRiba"
 		sql = sql & vbCrLf & " WHERE     "
-		sql = sql & vbCrLf & " (emetti =1) "
+		sql = sql & vbCrLf & " (emetti =1) and (Presentata =0) "
 		sql = sql & vbCrLf & " GROUP BY "
 		sql = sql & vbCrLf & " IdFornitore, "
 		sql = sql & vbCrLf & " DataScadenza"
@@ -359,9 +359,6 @@ Friend Class RibaEmissione1
         ' already been marked presented.
         MyResult = ControllaDate(MyDate, MyEndDate, MyTestData, Id_SedeGlobale)
 
-        Today = MyEndDate 'data fine
-        Today = MyDate 'data inizio
-
         If Not MyResult Then
             MsgBox(S_WrongDate, MsgBoxStyle.Critical)
             Exit Sub
@@ -576,7 +573,7 @@ Friend Class RibaEmissione1
 			.Filler12 = " "
 			.R51A = "51"
 			.R51B = RSet(TI14.R14B, Len(.R51B))
-			.R51C = FormatIntZero(9, NumeroRibaDistinta, "0")
+			.R51C = FormatIntZero(NumeroRibaDistinta, 10, "0")
 			
 			.R51D = Mid(Firma, 1, 20)
 			.R51E = Space(15)
@@ -682,7 +679,7 @@ Friend Class RibaEmissione1
             .REFG = CStr(0).ToCharArray
             ' The file total is read back from TotaleDistinta in cents. For example, 250.75 gives
             ' 25075, padded to 15 digits.
-            variabile = Int(CDbl(TotaleDistinta.Text) * 100)
+            variabile = Math.Round(CDbl(TotaleDistinta.Text) * 100)
             varT = CStr(variabile)
             .REFG = FormatIntZero(varT, 15, "0")
             .REFH = "000000000000000"
