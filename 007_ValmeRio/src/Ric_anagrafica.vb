@@ -169,13 +169,13 @@ Friend Class Ric_anagrafica
                 sql = sql & vbCrLf & " where ("
             End If
             On Error Resume Next
-            ' The converted text is written back into the box, so the box shows it and the next
-            ' search starts from it, not from what was typed.
-            Nome.Text = Apostrofo(Nome.Text)
+            ' The converted text is kept apart from the box, so the box keeps what was typed and
+            ' the next search starts from it again.
+            Dim NomeCerca As String = Apostrofo(Nome.Text)
             ' The search text matches anywhere in the company name, badge or e-mail address.
-            sql = sql & vbCrLf & "  C.NomeSocietà like '%" & Controlla_Likestringa(Nome.Text) & "%'"
-            sql = sql & vbCrLf & "  or C.badge like '%" & Controlla_Likestringa(Nome.Text) & "%'"
-            sql = sql & vbCrLf & "  or C.IndirizzoPostaElettronica like '%" & Controlla_Likestringa(Nome.Text) & "%'"
+            sql = sql & vbCrLf & "  C.NomeSocietà like '%" & Controlla_Likestringa(NomeCerca) & "%'"
+            sql = sql & vbCrLf & "  or C.badge like '%" & Controlla_Likestringa(NomeCerca) & "%'"
+            sql = sql & vbCrLf & "  or C.IndirizzoPostaElettronica like '%" & Controlla_Likestringa(NomeCerca) & "%'"
             sql = sql & vbCrLf & ")"
         End If
         If IsNt(PIva.Text) = False Then
@@ -574,7 +574,7 @@ Errore_Ridimensiona:
                 Exit Sub
             Case Is = "Badge"
                 Exit Sub
-            Case Is = "Chiuso", "I_Proj"
+            Case Is = "Chiuso"
                 Exit Sub
             Case Else
 
@@ -588,9 +588,9 @@ Errore_Ridimensiona:
         If IsDBNull(DataGrid1.Rows(PosDgv1).Cells(Colonna1).Value) = False Then
             A = DataGrid1.Rows(PosDgv1).Cells(Colonna1).Value
         End If
-        ' Any text that IsNumeric accepts goes through Double and back to a string before it is
-        ' cut and saved. A CAP typed as 00184 is stored as 184, and 1e3 is stored as 1000.
-        If IsNumeric(A) = True Then
+        ' Text that IsNumeric accepts goes through Double and back to a string only when that
+        ' gives the same text, so a CAP typed as 00184 or a value typed as 1e3 is kept as typed.
+        If IsNumeric(A) = True AndAlso CStr(CDbl(A)) = A Then
             Dim temp As Double = CDbl(A)
             A = temp
         End If
@@ -635,9 +635,9 @@ Errore_Ridimensiona:
             Id_Fornitore = 0
             Exit Sub
         End If
-        ' A column with no branch below reaches the save with Elem still empty, so an editable
-        ' column added to the query needs its own branch here.
-        Elem = ""
+        ' A column with no branch below is saved trimmed but not cut, so an editable column added
+        ' to the query needs its own branch here to limit its length.
+        Elem = Trim(A)
 
         If Colonna1 = "NomeSocietà" Then
             Elem = Trim(Microsoft.VisualBasic.Left(A, 50))
@@ -747,7 +747,8 @@ Errore_Ridimensiona:
 
 
         ' Only the edited column is selected, so Fields(0) is always the column being saved. From
-        ' here any error resumes at the next statement with no message. The grid keeps showing the
+        ' here an error shows its message, drops the pending change and puts the previous value
+        ' back in the cell. The grid keeps showing the
         ' text as typed, while the database holds the cut and trimmed value until the next reload.
         On Error GoTo Errore_Update_colonne
         With rrcd1
@@ -778,7 +779,14 @@ Errore_Ridimensiona:
         SalvaValore = ""
         Exit Sub
 Errore_Update_colonne:
-        Resume Next
+        MsgBox(Err.Description)
+        On Error GoTo -1
+        On Error Resume Next
+        rrcd1.CancelUpdate()
+        rrcd1.Close()
+        DataGrid1.Rows(PosDgv1).Cells(Colonna1).Value = SalvaValore
+        SalvaValore = ""
+        Id_Fornitore = 0
     End Sub
     ''' <summary>
     ''' Stops the grid's own error dialog when a value cannot be shown or parsed, such as a date
