@@ -22,11 +22,12 @@ Friend Class Ric_banca
 
     Private Sub Command2_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command2.Click
 
-        If IsNt(DataGrid1.Rows.Count) Then Exit Sub
-        ' The scroll position and current row are kept so that Ridimensiona can restore them when
-        ' the list is reloaded.
-        PosStart1 = DataGrid1.FirstDisplayedScrollingRowIndex
-        PosDgv1 = DataGrid1.CurrentRow.Index
+        If Not IsNt(DataGrid1.Rows.Count) Then
+            ' The scroll position and current row are kept so that Ridimensiona can restore them when
+            ' the list is reloaded.
+            PosStart1 = DataGrid1.FirstDisplayedScrollingRowIndex
+            PosDgv1 = DataGrid1.CurrentRow.Index
+        End If
         On Error Resume Next
 
         ' An Id_banca of 0 makes the "banche" form start a new bank rather than load an existing
