@@ -5,7 +5,8 @@ Module RicercaFiles
 
     ''' <summary>
     ''' Each Load routine sets up CD, shows it, then copies CD.FileName into the caller's Filename.
-    ''' The result is False only when an error is raised after the NOCancel handler is set.
+    ''' The result is False when an error is raised after the NOCancel handler is set, or when
+    ''' the dialog is cancelled in LoadMdfControl or LoadTxtControl.
     ''' </summary>
     Public Function LoadMdfControl(ByRef CD As OpenFileDialog, ByRef Filename As String) As Boolean
         Dim nf As Short
@@ -21,7 +22,10 @@ Module RicercaFiles
         ' files.
         CD.FileName = "C:\Programmi\Microsoft SQL Server\MSsql\Data\*.mdf"
         On Error GoTo NOCancel
-        CD.ShowDialog()
+        If CD.ShowDialog() <> DialogResult.OK Then
+            LoadMdfControl = False
+            Exit Function
+        End If
         Filename = CD.FileName
         FileClose(nf)
         LoadMdfControl = True
@@ -71,7 +75,10 @@ NOCancel:
             CD.DefaultExt = "Txt"
         End If
         On Error GoTo NOCancel
-        CD.ShowDialog()
+        If CD.ShowDialog() <> DialogResult.OK Then
+            LoadTxtControl = False
+            Exit Function
+        End If
         Filename = CD.FileName
         LoadTxtControl = True
         Exit Function
@@ -112,7 +119,7 @@ NOCancel:
 
         CD.Filter = "Zip files|*.zip"
         CD.FilterIndex = 2
-        CD.DefaultExt = "ZIP Code"
+        CD.DefaultExt = "zip"
         ' Setting folder and pattern together makes the dialog open on that folder and list its
         ' zip files.
         CD.FileName = "C:\coge\cogedati\*.zip"
