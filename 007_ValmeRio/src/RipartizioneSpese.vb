@@ -47,7 +47,7 @@ Partial Friend Class RipartizioneSpese
 			TblInput = TblInput & " and (Partitadoppia.IdSede = " & C_Sede & ")"
 
 			If Not IsNt(Text1.Text) Then
-				TblInput = TblInput & "  and  (NumeroTransazione > " & CDbl(Text1.Text) - 10
+				TblInput = TblInput & "  and  (NumeroTransazione > " & CDbl(Text1.Text) - 10 & " and NumeroTransazione < " & CDbl(Text1.Text) + 10
 				TblInput = TblInput & "  or NumeroTransazione > " & CDbl(Text1.Text) - 10 & _
 					" and NumeroTransazione < " & CDbl(Text1.Text) + 10 & ")"
 			End If
@@ -217,7 +217,7 @@ Partial Friend Class RipartizioneSpese
 			DataGrid1.Columns(3).HeaderText = "Descrizione movimento"
 			DataGrid1.Columns(3).Width = 350
 			DataGrid1.Columns(4).Width = 250
-			DataGrid1.Columns(4).HeaderText = "Progetto"
+			DataGrid1.Columns(4).HeaderText = "Conto"
 			DataGrid1.Columns(5).Visible = False
 			DataGrid1.Columns(6).Visible = False
 			DataGrid1.Columns(6).Visible = False
