@@ -630,8 +630,6 @@ NOvalida:
             Data_report.Text = Data.Text
         End If
 
-        Data_report.Text = Data.Text
-
         With Data_report
             .Select(0, Len(.Text))
         End With
