@@ -218,8 +218,9 @@ Partial Friend Class S_Partita_doppia_Dare
 
         If Not IsNt(C_conto_2) Then
             If F_UsaBadge(C_conto_2) Then
-                ' Reuses whatever query text sql holds at this moment. This branch never builds
-                ' one, so the list depends on the last query built anywhere in the form.
+                ' Lists all contacts; the badge below selects the entry.
+                sql = "SELECT  IdContatto, NomeSocietà + ' ' + Badge as NomeSocieta  From contatti"
+                sql = sql + vbCrLf & " ORDER BY NomeSocietà + ' ' + Badge "
                 CaricaCB(DataCombo3, sql, "NomeSocieta", "IdContatto")
                 If Not IsNt(C_fornitore_2) Then
 
@@ -935,10 +936,8 @@ Partial Friend Class S_Partita_doppia_Dare
             Data_report.Text = Data.Text
 
         End If
-        ' Runs every time the box is entered, whatever the test above found. The posting date
-        ' always overwrites the report date here, so only a report date typed after entering the
-        ' box reaches ControllaDate.
-        Data_report.Text = Data.Text
+        ' The posting date replaces the report date only when the test above finds it invalid
+        ' or still set to today.
 
         With Data_report
 
