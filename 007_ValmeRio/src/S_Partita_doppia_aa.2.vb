@@ -258,9 +258,9 @@ Partial Friend Class S_Partita_doppia_aa
 		' loaded with no text restored.
 		On Error Resume Next
 
-		' Reselects the current account by display text built as nomeconto then contoreport. This
-		' matches the item text in every branch except Option10.
-		DCBItem.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_Conto)
+		' Reselects the current account by display text built in the same order as the item text
+		' of the branch just loaded.
+		DCBItem.Text = CaricaValore("conti", If(Option10.Checked, "contoreport + ' ' + nomeconto", "nomeconto + ' ' + contoreport"), "idconto", C_Conto)
 
 	End Sub
 	
@@ -302,7 +302,7 @@ Partial Friend Class S_Partita_doppia_aa
 	''' currency in DataCombo4 and the date in Data_report.
 	''' </summary>
 	Private Sub AccountE_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles accountE.DoubleClick
-		
+		On Error Resume Next
 		If Not (IsNothing.IsNt(account.Text)) And Not (IsNothing.IsNt(C_Valuta)) Then
             accountE.Text = FormatNumber(Cambio(DataCombo4.Text, account.Text, Data_report.Text), 2)
 		End If
