@@ -291,9 +291,9 @@ salta:
         End If
 
 
-        ' From here on, including Aggiorna and the closing logic, runtime errors skip to the next
-        ' statement.
-        On Error Resume Next
+        ' From here on, including Aggiorna and the closing logic, runtime errors are reported and
+        ' the save stops.
+        On Error GoTo Errore_salvataggio
         ' An account may not be posted against itself. This applies with the same account and the
         ' same non-zero contact, or the same account with both contacts empty.
         If C_Conto = C_conto_2 And (C_Contatto = C_fornitore_2 And C_Contatto <> 0) Then
@@ -354,6 +354,7 @@ salta:
         End If
 
         Aggiorna()
+        If Errore Then Exit Sub
 
         ' After saving, only the amounts are reset, so the next entry keeps project, dates and
         ' account.
@@ -398,6 +399,11 @@ salta:
         End If
 
         Data.Focus()
+        Exit Sub
+
+Errore_salvataggio:
+        Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
 
     End Sub
     Private Sub Command2_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command2.Click
@@ -424,8 +430,10 @@ salta:
         C_IdGruppo_1 = 0
 
         C_Contatto = 0
+        C_Valuta = 0
 
         account.Text = "0,00"
+        accountE.Text = "0,00"
 
         Frame1.Visible = True
 
@@ -500,9 +508,9 @@ salta:
             Exit Sub
         End If
 
-        ' Entering the report date always overwrites it with the entry date, replacing any earlier
-        ' value.
-        Data_report.Text = Data.Text
+        ' The entry date replaces the report date only when the report date is not a valid date or
+        ' is still today's, so a report date set by the user is kept.
+        If Not IsDate(Data_report.Text) OrElse CDate(Data_report.Text) = Today Then Data_report.Text = Data.Text
 
         If ControllaDate(CDate(Data.Text), CDate(Data_report.Text), C_progetto_2, Id_SedeGlobale) = True Then
         Else
