@@ -27,8 +27,8 @@ Partial Friend Class S_Partita_doppia_aa
 #Disable Warning BC42353 ' La funzione 'CercaNelDataGrid' ha un valore restituito, ma in alcuni punti del codice non viene restituito un valore.
 #Disable Warning BC42105 ' La funzione non restituisce un valore su tutti i percorsi del codice. Controllare l'assenza di istruzioni Return alla fine della funzione e se tutte le istruzioni Return includono le espressioni da restituire
     Private Sub Aggiorna()
-        ' Until the handler below is installed, errors in the checks and the euro conversion are
-        ' ignored and execution continues.
+        ' Until the handler below is installed, errors in the checks are ignored and execution
+        ' continues.
         On Error Resume Next
         If Not (IsDate(Data.Text)) Then
             MsgBox(S_WrongDate, MsgBoxStyle.Critical)
@@ -79,6 +79,7 @@ Partial Friend Class S_Partita_doppia_aa
         ' Unless Check3 is ticked, the euro amount is recomputed from account at the Data_report
         ' date. When Check3 is ticked, the euro amount in accountE is kept as entered. Adding 0
         ' coerces the text to a number.
+        On Error GoTo errore
         If Not (IsNt(account.Text)) And Not (IsNt(C_Valuta)) Then
             If Not Check3.CheckState = CheckState.Checked Then
                 accountE.Text = FormatNumber(F_CambioInforEuro(account.Text + 0, Data_report.Text, DataCombo4.Text), 2)
@@ -319,10 +320,14 @@ Partial Friend Class S_Partita_doppia_aa
         Prepara_inserimento()
         VisualizzaTesta()
         Exit Sub
-' Each statement that fails is reported and then skipped, and execution continues with the next
-' statement.
+' A failing statement is reported, any pending row is discarded and the entry stops.
 errore:
         MsgBox(Err.Description)
-        Resume Next
+        Errore = True
+        If rrcd4.State <> ObjectStateEnum.adStateClosed Then
+            If rrcd4.EditMode <> EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
+            rrcd4.Close()
+        End If
+        Exit Sub
     End Sub
 End Class
