@@ -63,14 +63,15 @@ Partial Friend Class S_Partita_doppia_aa
 				POR = "Número da fatura já existe, duplicá-la?"
 				FRA = "Numéro de facture existe déjà, le doubler?"
 
-                ' Yes keeps the repeated number and moves on to the invoice date; No selects the
-                ' whole number so the user can type over it.
+                ' Yes keeps the repeated number and moves on to the invoice date; No moves focus
+                ' back to the number and selects it so the user can type over it.
                 If MsgBox(S_Ask, MsgBoxStyle.Question Or MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
 					' rrcd0 is closed on every path, so the next Leave can open it again.
 					rrcd0.Close()
 					DataFattura.Focus()
 				Else
 					rrcd0.Close()
+					Me.BeginInvoke(New System.Windows.Forms.MethodInvoker(Sub() NumeroFattura.Focus()))
 					With NumeroFattura
 						.SelectionStart = 0
 						.SelectionLength = Len(.Text)
@@ -233,14 +234,14 @@ Partial Friend Class S_Partita_doppia_aa
     End Sub
 
     ''' <summary>
-    ''' Sets every caption from Id_LinguaClient; the combo's own text is not read here.
+    ''' Sets every caption from the language in the combo, or from Id_LinguaClient when the combo is empty.
     ''' </summary>
     Private Sub TraduciFormS_partita_doppia_aa()
         ' A failing caption is skipped so the rest are still set.
         On Error Resume Next
 
 
-        Select Case Id_LinguaClient
+        Select Case IIf(ComboLingua.Text <> "", ComboLingua.Text, Id_LinguaClient)
             Case "EN"
                 Frame1.Text = "Account to be debited" 'Account to be debited
                 Frame4.Text = "Detailles"
