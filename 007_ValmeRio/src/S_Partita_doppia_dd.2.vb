@@ -196,7 +196,7 @@ Partial Friend Class S_Partita_doppia_dd
         ' failing lookup is skipped and the text stays as it was.
         CaricaCB(DCBItem, sql, "NomeConto", "idconto")
         On Error Resume Next
-        DCBItem.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_Conto)
+        DCBItem.Text = CaricaValore("conti", If(Option10.Checked, "contoreport + ' ' + nomeconto", "nomeconto + ' ' + contoreport"), "idconto", C_Conto)
     End Sub
 
     Private Sub Account_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles account.Enter
@@ -254,6 +254,7 @@ Partial Friend Class S_Partita_doppia_dd
     ''' over a typed value.
     ''' </summary>
     Private Sub AccountE_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles accountE.DoubleClick
+        On Error Resume Next
         If Not IsNt(account.Text) And Not IsNt(C_Valuta) Then
             accountE.Text = FormatNumber(Cambio(DataCombo4.Text, account.Text, Data_report.Text), 2)
         End If
