@@ -23,8 +23,9 @@ Partial Friend Class S_Partita_doppia_dd
 
         If Not IsNothing.IsNt(C_Conto) Then
             On Error Resume Next
-            ' Errors from the budget lookup or the recordset are skipped here, so Saldo1 and
-            ' S_budget can keep values from an earlier account when a lookup fails.
+            ' Errors from the budget lookup or the recordset are skipped here. Saldo1 is reset to
+            ' 0 first so a failed lookup does not leave an earlier account's value.
+            Saldo1.Text = 0
             Saldo1.Text = VB.FormatNumber(GestisciBudgetTmp.Speso_budget(0, C_Conto, C_progetto_2, 0, 0), 2)
             rrcd0.Open("select * from conti where idconto= " & C_Conto, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
             ' Resetting to 0 first means an account outside mastro 4 never shows the previous
@@ -208,10 +209,9 @@ Partial Friend Class S_Partita_doppia_dd
     Private Sub Command1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command1.Click
         Me.Cursor = Cursors.Default
 
-        ' From here on, a runtime error does not stop the save handler. Execution continues at the
-        ' next statement, so any check below may be passed over by an error rather than by its
-        ' condition.
-        On Error Resume Next
+        ' From here on, a runtime error stops the save handler. Execution jumps to 2020, where the
+        ' error is reported and nothing further is saved, reset or closed.
+        On Error GoTo 2020
 
         If IsNothing.IsNt(C_progetto_2) Then
 
@@ -331,6 +331,7 @@ Partial Friend Class S_Partita_doppia_dd
 
         ' Amounts reset to the comma-decimal text "0,00" so the next entry starts from zero.
         Aggiorna()
+        If Errore Then Exit Sub
         account.Text = "0,00"
         accountE.Text = "0,00"
         Me.Cursor = Cursors.Default
@@ -392,6 +393,7 @@ Partial Friend Class S_Partita_doppia_dd
         Exit Sub
 
 2020:
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
 
 
     End Sub
@@ -550,11 +552,12 @@ Partial Friend Class S_Partita_doppia_dd
         If Not IsDate(Data.Text) Then
             MsgBox(S_WrongDate, MsgBoxStyle.Critical)
             Data.Focus()
+            Exit Sub
         End If
 
-        ' Entering the report date always overwrites it with the entry date, so it must be edited
-        ' after focus arrives.
-        Data_report.Text = Data.Text
+        ' The entry date replaces the report date only when the report date is not a valid date or
+        ' is still today's, so a report date set by the user is kept.
+        If Not IsDate(Data_report.Text) OrElse CDate(Data_report.Text) = Today Then Data_report.Text = Data.Text
         If Not ControllaDate(CDate(Me.Data.Text), CDate(Me.Data_report.Text), C_progetto_2, Id_SedeGlobale) Then
             MsgBox(S_WrongDate, MsgBoxStyle.Critical)
             Data.Focus()
