@@ -13,8 +13,8 @@ Partial Friend Class S_Partita_doppia_dd
 	Private Sub Aggiorna()
         Dim Nr_trans As Double
 		
-		' An error shows its message and resumes at the next statement, so the steps after a
-		' failing one still run.
+		' An error shows its message and stops the save, so the steps after a failing one do not
+		' run.
 		On Error GoTo errore
 		
 		If Not IsDate(Data.Text) Then
@@ -261,7 +261,12 @@ Partial Friend Class S_Partita_doppia_dd
 		Exit Sub
 errore: 
 		MsgBox(Err.Description)
-		Resume Next
+		Errore = True
+		If rrcd4.State <> ObjectStateEnum.adStateClosed Then
+			If rrcd4.EditMode = EditModeEnum.adEditAdd Then rrcd4.CancelUpdate()
+			rrcd4.Close()
+		End If
+		Exit Sub
 	End Sub
 	
 	
