@@ -108,6 +108,7 @@ Partial Class S_Partita_doppia_dd
                     DataFattura.Focus()
                 Else
                     rrcd0.Close()
+                    Me.BeginInvoke(New System.Windows.Forms.MethodInvoker(Sub() NumeroFattura.Focus()))
                     With NumeroFattura
                         .Select(0, Len(.Text))
                     End With
@@ -241,7 +242,7 @@ Partial Class S_Partita_doppia_dd
         TblInput = "Select IDMacro from gruppicoge where idgruppo = " & C_IdGruppo_1
         rrcd10.Open(TblInput, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         On Error GoTo Err_00
-        rrcd0.MoveFirst()
+        If (rrcd0.State And ObjectStateEnum.adStateOpen) <> 0 Then rrcd0.MoveFirst()
         ' The supplier's group is written back only when the group's IdMacro is 1 or 4. For any
         ' other value, contatti is left as it is.
         If rrcd10.Fields("IdMacro").Value = 1 Or rrcd10.Fields("IdMacro").Value = 4 Then
@@ -261,7 +262,7 @@ Partial Class S_Partita_doppia_dd
 ' recordsets are closed either way.
 Err_00:
         rrcd10.Close()
-        rrcd0.Close()
+        If (rrcd0.State And ObjectStateEnum.adStateOpen) <> 0 Then rrcd0.Close()
     End Sub
 
     Private Sub TraduciFormS_partita_doppia_dd()
