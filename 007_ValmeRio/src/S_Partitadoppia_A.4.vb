@@ -219,9 +219,9 @@ no3:
             GoTo esci_salvataggio
         End If
 
-        ' From here to the end of the handler a runtime error moves on to the next statement,
-        ' Aggiorna included, instead of stopping the handler.
-        On Error Resume Next
+        ' From here to the end of the handler a runtime error, Aggiorna included, stops the
+        ' save and is reported, leaving the fields as they are.
+        On Error GoTo errore_salvataggio
         ' An entry may not post to the account and contact already held in C_conto_2 and
         ' C_fornitore_2; a zero contact does not count as a match here.
         If C_Conto = C_conto_2 And (C_Contatto = C_fornitore_2 And C_Contatto <> 0) Then
@@ -275,6 +275,7 @@ no3:
         End If
 
         Aggiorna()
+        If Errore Then Exit Sub
 
         account.Text = "0,00"
         accountE.Text = "0,00"
@@ -308,6 +309,11 @@ no3:
         ' With none of those screens loaded the form stays open, ready for the next entry with the
         ' same project and account.
         Data.Focus()
+        Exit Sub
+errore_salvataggio:
+        Errore = True
+        Me.Cursor = System.Windows.Forms.Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
 esci_salvataggio:
     End Sub
 
@@ -396,8 +402,9 @@ esci_salvataggio:
             Data.Focus()
             Exit Sub
         End If
-        ' Each time the field is entered, the report date is reset to the entry date.
-        Data_report.Text = Data.Text
+        ' The entry date replaces the report date only when the report date is not a valid date or
+        ' is still today's, so a report date set by the user is kept.
+        If Not IsDate(Data_report.Text) OrElse CDate(Data_report.Text) = Today Then Data_report.Text = Data.Text
         If Not ControllaDate(Data.Text, Data_report.Text, C_progetto_2, Id_SedeGlobale) = True Then
             MsgBox(S_WrongDate(), 16)
             Data.Focus()
