@@ -73,8 +73,7 @@ Partial Friend Class S_Partitadoppia_A
                     If Not IsNt(account.Text) And Not IsNt(C_Valuta) And Check3.CheckState <> System.Windows.Forms.CheckState.Checked Then accountE.Text = FormatNumber(F_CambioInforEuro(account.Text + 0, Data_report.Text, DataCombo4.Text), 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
 
                     ' From here a failing statement jumps to E0, which shows the message and
-                    ' resumes at the next statement. An error therefore does not stop either row
-                    ' from being written.
+                    ' ends the save without going on to the following statements.
                     On Error GoTo E0
                     ' Both rows and the later updates use whatever NumeroTransazione holds after
                     ' this call.
@@ -154,7 +153,7 @@ Partial Friend Class S_Partitadoppia_A
                     rrcd4.Fields("idsede").Value = Id_SedeGlobale
                     rrcd4.Fields("numerotransazione").Value = NumeroTransazione
                     If F_UsaBadge(rrcd4.Fields("idconto").Value) Then
-                        rrcd4.Fields("Badge").Value = N_Badge
+                        rrcd4.Fields("Badge").Value = P_BadgeOri
                         rrcd4.Fields("idContatto").Value = 0
                     End If
                     ' Definito follows the same Check3 that decides whether the euro amount is
@@ -327,11 +326,14 @@ Partial Friend Class S_Partitadoppia_A
         End If
         Exit Sub
 
-' After the message, execution goes back to the statement after the failing one. The rest of the
-' save continues.
+' After the message, any pending row is cancelled, the recordset is closed and the save ends.
 E0:
         MsgBox(Err.Description)
-        Resume Next
+        Errore = True
+        If rrcd4.State = ADODB.ObjectStateEnum.adStateOpen Then
+            If rrcd4.EditMode = ADODB.EditModeEnum.adEditAdd Then rrcd4.CancelUpdate()
+            rrcd4.Close()
+        End If
 	End Sub
 #End Region
 End Class
