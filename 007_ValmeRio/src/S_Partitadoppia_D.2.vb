@@ -229,6 +229,7 @@ Partial Friend Class S_Partitadoppia_D
         End If
     End Sub
     Private Sub AccountE_DoubleClick(ByVal sender As Object, ByVal e As EventArgs) Handles accountE.DoubleClick
+        On Error Resume Next
         If Not IsNt(account.Text) And Not IsNt(C_Valuta) Then
             ' A double click always recomputes the euro amount from the local amount at the report
             ' date in the currency shown in DataCombo4, overwriting what was typed.
