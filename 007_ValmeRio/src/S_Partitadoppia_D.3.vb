@@ -215,12 +215,18 @@ Partial Friend Class S_Partitadoppia_D
 
             On Error Resume Next
             rrcd0.Open("select * from conti where idconto= " & C_Conto, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-            ' The budget shows 0 unless the account has Idmastro 4. Because errors are ignored, a
-            ' failed Open still leaves 0 here, and the balance lines below still run.
-            S_budget.Text = 0
-            If rrcd0.Fields("Idmastro").Value = 4 Then S_budget.Text = FormatNumber(Valore_budget(C_progetto_2, C_Conto), 2)
+            ' The budget shows 0 unless the account has Idmastro 4. A failed Open is reported
+            ' and leaves the budget empty, and the balance lines below still run.
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description, MsgBoxStyle.Exclamation)
+                S_budget.Text = ""
+            Else
+                S_budget.Text = 0
+                If rrcd0.Fields("Idmastro").Value = 4 Then S_budget.Text = FormatNumber(Valore_budget(C_progetto_2, C_Conto), 2)
 
-            rrcd0.Close()
+                rrcd0.Close()
+            End If
+            On Error GoTo 0
 
             ' Spending is totalled for the contact alone when one is chosen, otherwise for the
             ' account within C_progetto_2. It is shown with two decimals, e.g. 1234.5 as 1,234.50
