@@ -289,6 +289,7 @@ Partial Friend Class S_Partitadoppia_D
                     ' Amounts go back to "0,00" after the record is written, so the next entry
                     ' never inherits the previous figures.
                     Call Aggiorna()
+                    If Errore Then Exit Sub
                     account.Text = "0,00"
                     accountE.Text = "0,00"
 
@@ -468,9 +469,9 @@ Partial Friend Class S_Partitadoppia_D
             Exit Sub
         End If
 
-        ' Entering the report date always overwrites it with the entry date; the user edits from
-        ' there.
-        Data_report.Text = Data.Text
+        ' The entry date replaces the report date only when the report date is not a valid date or
+        ' is still today's, so a report date set by the user is kept.
+        If Not IsDate(Data_report.Text) OrElse CDate(Data_report.Text) = Today Then Data_report.Text = Data.Text
         If ControllaDate(Data.Text, Data_report.Text, C_progetto_2, Id_SedeGlobale) <> True Then
             MsgBox(S_WrongDate(), MsgBoxStyle.Critical)
 
