@@ -13,11 +13,13 @@ Partial Friend Class S_Partitadoppia_D
 		On Error GoTo AggiornaError
 		'
 		Dim N_transazione As Double
+		Dim InTransazione As Boolean = False
 		'
 		If Not IsDate(Data.Text) Then
 			MsgBox(S_WrongDate,MsgBoxStyle.Critical )
 			Data.Focus()
 			Errore = True
+			Exit Sub
 		End If
 		'
 		'nr Transazione
@@ -27,6 +29,7 @@ Partial Friend Class S_Partitadoppia_D
 			MsgBox(S_WrongDate,MsgBoxStyle.Critical )
 			Data_report.Focus()
 			Errore = True
+			Exit Sub
 		End If
 		If IsNt(C_SedeCompetenza) Then
 			ComboSede.Focus()
@@ -77,6 +80,8 @@ Partial Friend Class S_Partitadoppia_D
 		Tbloutput1 = "select * from partitadoppia where idtransazione =0"
         ' The filter serves only to open an updatable keyset recordset with a pessimistic lock for
         ' AddNew. Both rows of the transaction are written through it before it is closed.
+        cn.BeginTrans()
+        InTransazione = True
         rrcd4.Open(Tbloutput1, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         rrcd4.AddNew()
 		rrcd4.Fields("dataTransazione").Value = Data.Text
@@ -246,6 +251,8 @@ Partial Friend Class S_Partitadoppia_D
         rrcd4.Fields("TassoCambio").Value = 1 / F_TassoRendiconto(StringaValuta(rrcd4.Fields("IdValuta").Value), rrcd4.Fields("DataReport").Value, rrcd4.Fields("idprogettorendiconto").Value)
         rrcd4.Update()
 		rrcd4.Close()
+		cn.CommitTrans()
+		InTransazione = False
 		'
 		'aggiorna il Loco
 		P_AggiornaLoco(N_transazione, Id_SedeGlobale)
@@ -259,11 +266,16 @@ Partial Friend Class S_Partitadoppia_D
         Prepara_inserimento()
 		'
 		Exit Sub
-' Resume Next continues with the statement after the failing one, so the later steps still run
-' after the message.
+' After the message the pending rows are discarded and the later steps are skipped.
 AggiornaError: 
 		MsgBox(Err.Description)
-		Resume Next
+		Errore = True
+		If rrcd4.State = ObjectStateEnum.adStateOpen Then
+			If rrcd4.EditMode <> EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
+			rrcd4.Close()
+		End If
+		If InTransazione Then cn.RollbackTrans()
+		Exit Sub
 	End Sub
 	Private Sub S_Partita_doppia_dd_FormClosed(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
 		' Cleanup keeps going even if one step fails.
