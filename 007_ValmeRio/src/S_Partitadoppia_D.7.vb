@@ -41,14 +41,15 @@ Partial Friend Class S_Partitadoppia_D
                 ESP = "Ya existe el número de la factura, el doble que?"
                 POR = "Número da fatura já existe, duplicá-la?"
                 FRA = "Numéro de facture existe déjà, le doubler?"
-                ' Yes keeps the duplicate number and moves on to the date; No only highlights the
-                ' number, and focus is not moved back.
+                ' Yes keeps the duplicate number and moves on to the date; No moves focus back to
+                ' the number and highlights it.
                 If MsgBox(S_Ask(), MsgBoxStyle.YesNo + MsgBoxStyle.Question) = MsgBoxResult.Yes Then
                     rrcd0.Close()
                     DataFattura.Focus()
                     Exit Sub
                 Else
                     rrcd0.Close()
+                    Me.BeginInvoke(New System.Windows.Forms.MethodInvoker(Sub() NumeroFattura.Focus()))
                     NumeroFattura.Select(0, Len(NumeroFattura.Text))
                 End If
             Else
@@ -203,7 +204,7 @@ Partial Friend Class S_Partitadoppia_D
         ' to Esci.
         On Error GoTo Esci
 
-        rrcd0.MoveFirst()
+        rrcd10.MoveFirst()
 
         ' If the group has no row, reading IdMacro raises an error and control jumps to Esci.
         If rrcd10.Fields("IdMacro").Value = 1 Or rrcd10.Fields("IdMacro").Value = 4 Then
@@ -226,7 +227,7 @@ Partial Friend Class S_Partitadoppia_D
 ' Reached on both the normal and the error path, so both recordsets are closed either way.
 Esci:
         rrcd10.Close()
-        rrcd0.Close()
+        If rrcd0.State = ADODB.ObjectStateEnum.adStateOpen Then rrcd0.Close()
 
     End Sub
 
