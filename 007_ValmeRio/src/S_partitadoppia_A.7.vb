@@ -90,6 +90,7 @@ Partial Class S_Partitadoppia_A
           Exit Sub
         Else
           rrcd0.Close()
+          Me.BeginInvoke(New System.Windows.Forms.MethodInvoker(Sub() NumeroFattura.Focus()))
           With NumeroFattura
             .Select(0, Len(.Text))
           End With
