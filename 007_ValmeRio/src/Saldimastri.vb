@@ -436,7 +436,7 @@ L1:
         sql = sql & vbCrLf & " gruppicoge.Gruppi, "
         sql = sql & vbCrLf & " gruppicoge.Sottogruppi,"
         sql = sql & vbCrLf & " contatti.nomesocietà"
-        sql = sql & vbCrLf & " , B.città"
+        If RaggruppaSedeAmm Then sql = sql & vbCrLf & " , B.città"
         If RaggruppaValuta Then
             sql = sql & vbCrLf & ",  Valute.Descrizione "
         End If
@@ -837,7 +837,7 @@ L1:
         sql = sql & vbCrLf & " gruppicoge.Gruppi, "
         sql = sql & vbCrLf & " gruppicoge.Sottogruppi,"
         sql = sql & vbCrLf & " contatti.nomesocietà"
-        sql = sql & vbCrLf & " , B.città"
+        If RaggruppaSedeAmm Then sql = sql & vbCrLf & " , B.città"
         If RaggruppaValuta Then
             sql = sql & vbCrLf & ",  Valute.Descrizione "
         End If
@@ -1027,9 +1027,13 @@ L1:
         sql = sql & vbCrLf & " progetti.TitoloBreve,"
         sql = sql & vbCrLf & " " & NomeContabilità & ".DataTransazione "
         On Error GoTo L1
+        ErrOpen = False
         rrcd1.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         Exit Sub
 L1:
+        ErrOpen = True
+        MsgBox(Err.Description)
+        Close_rrcd()
     End Sub
     ''' <summary>
     ''' Lists contact entries over the range without any carry-forward. It also leaves out the
