@@ -137,13 +137,18 @@ Partial Friend Class ScadenziariRegistrazionePagamenti
                                     rrcd1.Fields("presentata").Value = 0
                                     rrcd1.Fields("Seleziona").Value = 1
                                     ' The residual row is saved before the original is changed.
+                                    Err.Clear()
                                     rrcd1.Update()
-                                    ' The original keeps only the paid part (600 in the example
-                                    ' above) and is deselected, so only the residual carries the
-                                    ' open amount.
-                                    .Fields("ImportoPagamento").Value = DataGrid1.Rows(C_rig).Cells("ImportoPagato").Value
-                                    .Fields("Seleziona").Value = 0
-                                    .Update()
+                                    If Err.Number <> 0 Then
+                                        rrcd1.CancelUpdate()
+                                    Else
+                                        ' The original keeps only the paid part (600 in the example
+                                        ' above) and is deselected, so only the residual carries the
+                                        ' open amount.
+                                        .Fields("ImportoPagamento").Value = DataGrid1.Rows(C_rig).Cells("ImportoPagato").Value
+                                        .Fields("Seleziona").Value = 0
+                                        .Update()
+                                    End If
 
 
                                 End If
