@@ -93,6 +93,13 @@ Partial Friend Class ScadenziariRegistrazionePagamenti
 
                 Importoapagare = Math.Round(importoPagamento - ImportoAperto, 2)
 
+                If Importoapagare < 0 Then
+                    DataGrid1.Rows(PosDgv1).Cells(colname).Value = SalvaValore
+                    SalvaValore = ""
+                    SalvaValoreVal = ""
+                    Exit Sub
+                End If
+
                 ' The new instalment's second amount is the remainder of the original, not a
                 ' recomputation from the rate. That way the two parts always add up to the
                 ' original ImportoPagamentoVal even after rounding.
@@ -228,11 +235,11 @@ Partial Friend Class ScadenziariRegistrazionePagamenti
 
             sql = sql & vbCrLf & " ((IdGruppi like 'C.IV.%' and Idmastro = 3)"
             sql = sql & vbCrLf & " OR"
-            sql = sql & vbCrLf & " (idgruppi ='B.IV%'  and Idmastro = 2))"
-
-            CaricaCB2(DCBItem, sql, "nomeConto", "idconto")
+            sql = sql & vbCrLf & " (idgruppi like 'B.IV%'  and Idmastro = 2))"
 
             sql = sql & vbCrLf & " ORDER BY IdGruppi,IdMastro Desc, NomeConto "
+
+            CaricaCB2(DCBItem, sql, "nomeConto", "idconto")
 
             On Error Resume Next
             DCBItem.Text = CaricaValore("conti", "nomeconto", "idconto", C_IdConto)
@@ -253,7 +260,7 @@ Partial Friend Class ScadenziariRegistrazionePagamenti
             sql = sql & vbCrLf & " (IdGruppi like 'C.IV.%' and Idmastro = 3)"
 
             sql = sql & vbCrLf & " OR"
-            sql = sql & vbCrLf & " (idgruppi ='B.IV%'  and Idmastro = 2)"
+            sql = sql & vbCrLf & " (idgruppi like 'B.IV%'  and Idmastro = 2)"
 
             sql = sql & vbCrLf & " ORDER BY IdGruppi,IdMastro Desc, NomeConto "
 
@@ -384,6 +391,7 @@ Partial Friend Class ScadenziariRegistrazionePagamenti
                     Data_report.SelectionStart = 0
                     Data_report.SelectionLength = Len(Data_report.Text)
                     Data_report.Focus()
+                    Exit Select
 
                 Else
                     Data_report.Text = TestoData
@@ -440,7 +448,7 @@ Partial Friend Class ScadenziariRegistrazionePagamenti
         sql += vbCrLf & " (IdGruppi like 'C.IV.%' and Idmastro = 3)"
 
         sql += vbCrLf & " OR"
-        sql += vbCrLf & " (idgruppi ='B.IV%'  and Idmastro = 2)"
+        sql += vbCrLf & " (idgruppi like 'B.IV%'  and Idmastro = 2)"
 
         sql += vbCrLf & " ORDER BY IdGruppi,IdMastro Desc, NomeConto "
 
