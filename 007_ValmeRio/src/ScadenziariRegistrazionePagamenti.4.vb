@@ -495,10 +495,11 @@ Partial Friend Class ScadenziariRegistrazionePagamenti
             ' Rows whose Seleziona is NULL fail "not seleziona = 0" and are not counted.
             .Open(" SELECT sum(Importopagamento) as Totale FROM fornitoripagamenti   where not seleziona =0", cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockOptimistic)
             If Not .EOF Then
-                ' When no row is selected, SUM returns NULL and TotalePagamento keeps its previous
-                ' text.
+                ' When no row is selected, SUM returns NULL and TotalePagamento shows zero.
                 If Not IsNothing.IsNt(.Fields("Totale").Value) Then
                     TotalePagamento.Text = FormatNumber(.Fields("Totale").Value, 2)
+                Else
+                    TotalePagamento.Text = FormatNumber(0, 2)
                 End If
                 .Close()
             End If
