@@ -85,7 +85,7 @@ Partial Friend Class ScadenziariRegistrazionePagamenti
                 IdProgetto = rrcd5!idprogettorendiconto
                 ' Project ids above 10000001 take their office from the project; otherwise the
                 ' row's own office is used.
-                If Not IsNt(rrcd5!idprogettorendiconto) And rrcd5!idprogettorendiconto > 10000001 Then
+                If Not IsNt(rrcd5!idprogettorendiconto) AndAlso rrcd5!idprogettorendiconto > 10000001 Then
                     C_SedeCompetenza = Sede_progetto(rrcd5!idprogettorendiconto)
                 Else
                     C_SedeCompetenza = rrcd5!idsedecompetenza
@@ -116,7 +116,7 @@ Partial Friend Class ScadenziariRegistrazionePagamenti
                 'funzione che identifica pn unica
                 Iddebitore = rrcd5!idFornitore
                 IdProgetto = rrcd5!idprogettorendiconto
-                If Not IsNt(rrcd5!idprogettorendiconto) And rrcd5!idprogettorendiconto > 10000001 Then
+                If Not IsNt(rrcd5!idprogettorendiconto) AndAlso rrcd5!idprogettorendiconto > 10000001 Then
                     C_SedeCompetenza = Sede_progetto(rrcd5!idprogettorendiconto)
                 Else
                     C_SedeCompetenza = rrcd5!idsedecompetenza
@@ -144,7 +144,7 @@ Partial Friend Class ScadenziariRegistrazionePagamenti
                     'funzione che identifica pn unica
                     Iddebitore = rrcd5!idFornitore
                     IdProgetto = rrcd5!idprogettorendiconto
-                    If Not IsNt(rrcd5!idprogettorendiconto) And rrcd5!idprogettorendiconto > 10000001 Then
+                    If Not IsNt(rrcd5!idprogettorendiconto) AndAlso rrcd5!idprogettorendiconto > 10000001 Then
                         C_SedeCompetenza = Sede_progetto(rrcd5!idprogettorendiconto)
                     Else
                         C_SedeCompetenza = rrcd5!idsedecompetenza
@@ -159,7 +159,7 @@ Partial Friend Class ScadenziariRegistrazionePagamenti
 
                 Else
                     ' Same supplier and project but a new office also closes the group.
-                    If Not C_SedeCompetenza = rrcd5!idsedecompetenza Then
+                    If Not (IdProgetto > 10000001) AndAlso Not C_SedeCompetenza = rrcd5!idsedecompetenza Then
 
                         Aggiorna_pn(Importo, IdProgetto, Iddebitore)
                         P_AggiornaNrPr(iii, Id_SedeGlobale)
@@ -167,7 +167,7 @@ Partial Friend Class ScadenziariRegistrazionePagamenti
 
                         Iddebitore = rrcd5!idFornitore
                         IdProgetto = rrcd5!idprogettorendiconto
-                        If Not IsNt(rrcd5!idprogettorendiconto) And rrcd5!idprogettorendiconto > 10000001 Then
+                        If Not IsNt(rrcd5!idprogettorendiconto) AndAlso rrcd5!idprogettorendiconto > 10000001 Then
                             C_SedeCompetenza = Sede_progetto(rrcd5!idprogettorendiconto)
                         Else
                             C_SedeCompetenza = rrcd5!idsedecompetenza
