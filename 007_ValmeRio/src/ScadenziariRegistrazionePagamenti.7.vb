@@ -81,7 +81,7 @@ Partial Friend Class ScadenziariRegistrazionePagamenti
                 MemNomesocietà = rrcd5.Fields("NomeSocietà").Value
                 ' For project ids above 10000001, the site comes from Sede_progetto. Otherwise it
                 ' comes from the row's idsedecompetenza.
-                If Not IsNt(rrcd5.Fields("idprogettorendiconto").Value) And rrcd5.Fields("idprogettorendiconto").Value > 10000001 Then
+                If Not IsNt(rrcd5.Fields("idprogettorendiconto").Value) AndAlso rrcd5.Fields("idprogettorendiconto").Value > 10000001 Then
                     C_SedeCompetenza = Sede_progetto(rrcd5.Fields("idprogettorendiconto").Value)
                 Else
                     C_SedeCompetenza = rrcd5.Fields("idsedecompetenza").Value
@@ -117,7 +117,7 @@ Partial Friend Class ScadenziariRegistrazionePagamenti
                 MemIdFornitore = rrcd5.Fields("idFornitore").Value
                 C_idprogettorendiconto = rrcd5.Fields("idprogettorendiconto").Value
                 MemNomesocietà = rrcd5.Fields("NomeSocietà").Value
-                If Not IsNt(rrcd5.Fields("idprogettorendiconto").Value) And rrcd5.Fields("idprogettorendiconto").Value > 10000001 Then
+                If Not IsNt(rrcd5.Fields("idprogettorendiconto").Value) AndAlso rrcd5.Fields("idprogettorendiconto").Value > 10000001 Then
                     C_SedeCompetenza = Sede_progetto(rrcd5.Fields("idprogettorendiconto").Value)
                 Else
                     C_SedeCompetenza = rrcd5.Fields("idsedecompetenza").Value
@@ -152,7 +152,7 @@ Partial Friend Class ScadenziariRegistrazionePagamenti
                     MemIdFornitore = rrcd5.Fields("idFornitore").Value
                     C_idprogettorendiconto = rrcd5.Fields("idprogettorendiconto").Value
                     MemNomesocietà = rrcd5.Fields("NomeSocietà").Value
-                    If Not IsNt(rrcd5.Fields("idprogettorendiconto").Value) And rrcd5.Fields("idprogettorendiconto").Value > 10000001 Then
+                    If Not IsNt(rrcd5.Fields("idprogettorendiconto").Value) AndAlso rrcd5.Fields("idprogettorendiconto").Value > 10000001 Then
                         C_SedeCompetenza = Sede_progetto(rrcd5.Fields("idprogettorendiconto").Value)
                     Else
                         C_SedeCompetenza = rrcd5.Fields("idsedecompetenza").Value
@@ -169,7 +169,7 @@ Partial Friend Class ScadenziariRegistrazionePagamenti
                 Else
                     ' C_SedeCompetenza may hold the value from Sede_progetto rather than the row's
                     ' idsedecompetenza.
-                    If Not (C_SedeCompetenza = rrcd5.Fields("idsedecompetenza").Value) Then
+                    If Not (C_SedeCompetenza = rrcd5.Fields("idsedecompetenza").Value) AndAlso (IsNt(rrcd5.Fields("idprogettorendiconto").Value) OrElse rrcd5.Fields("idprogettorendiconto").Value <= 10000001) Then
                         'aggiorna pagamento
                         Aggiorna_pn2023(MemImporto, MemImportovaluta, C_idprogettorendiconto, MemIdFornitore)
                         rrcd25.Close()
@@ -187,7 +187,7 @@ Partial Friend Class ScadenziariRegistrazionePagamenti
                         MemIdFornitore = rrcd5.Fields("idFornitore").Value
                         C_idprogettorendiconto = rrcd5.Fields("idprogettorendiconto").Value
                         MemNomesocietà = rrcd5.Fields("NomeSocietà").Value
-                        If Not IsNt(rrcd5.Fields("idprogettorendiconto").Value) And rrcd5.Fields("idprogettorendiconto").Value > 10000001 Then
+                        If Not IsNt(rrcd5.Fields("idprogettorendiconto").Value) AndAlso rrcd5.Fields("idprogettorendiconto").Value > 10000001 Then
                             C_SedeCompetenza = Sede_progetto(rrcd5.Fields("idprogettorendiconto").Value)
                         Else
                             C_SedeCompetenza = rrcd5.Fields("idsedecompetenza").Value
