@@ -20,6 +20,10 @@ Friend Class Scegli_Conto
 		sql = sql & vbCrLf & " where "
 		sql = sql & vbCrLf & " Id = " & Val(N_riga.Text)
 		rrcd1.Open((sql), cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+		If rrcd1.EOF Then
+			rrcd1.Close()
+			Exit Sub
+		End If
 		
 		
 		' idconto is assigned first because idconto1 is computed from the value just stored in
