@@ -15,8 +15,9 @@ Friend Class Scegli_SedeEBasta
         DCSede.Text = DCSede.GetItemText(DCSede.SelectedItem)
         If IsLd("Avvio_Anagrafica") Then
             Button5.Focus()
+        Else
+            Command1.Focus()
         End If
-        Command1.Focus()
     End Sub
 
 
