@@ -40,11 +40,11 @@ Friend Class Scegli_date
         End If
 
         If Not IsDate(Datafine.Text) Then
-            Datainizio.Focus()
+            Datafine.Focus()
             Exit Sub
         End If
         If IsNothing.IsNt(Datafine.Text) Then
-            Datainizio.Focus()
+            Datafine.Focus()
             Exit Sub
         End If
         Me.Cursor = System.Windows.Forms.Cursors.AppStarting
