@@ -22,6 +22,7 @@ Partial Friend Class Scegli_sedeGm
         Dim r1 As Double
         Dim rr As Double
         Dim NumeroSedeAmm As Double
+        Dim IdProgettoPrec As Object = Id_Progetto
         ' An empty office or an unparsable date ends the click with no message. IsDate must pass
         ' before CDate and Year are applied.
         If IsNothing.IsNt(F_sede) Then
@@ -587,7 +588,7 @@ Partial Friend Class Scegli_sedeGm
         sql = sql + vbCrLf & " P.idsedeamm,"
         sql = sql + vbCrLf & " P.idValuta"
 
-        ' From here until On Error Resume Next takes over in the cash-flow loop, any runtime error
+        ' From here on, apart from the sheet rename in the cash-flow loop, any runtime error
         ' jumps to ripeti. The handler shows the message and resumes at the statement after the
         ' one that failed, so the export goes on with that step missing.
         On Error GoTo ripeti
@@ -727,8 +728,8 @@ Partial Friend Class Scegli_sedeGm
         ' calls.
         ExpIntroiti(F_sede, Year(Datafine.Text), 0)
 
-        ' Id_Progetto is not set earlier in this method. On a later click it still holds the last
-        ' project of the previous cash-flow loop.
+        ' Id_Progetto is not set earlier in this method. It holds the value it had before the
+        ' click, which is restored at the end of each click.
         ExpInvioFondi(F_sede, AnnoPrev, Id_Progetto)
 
         MyXl.Application.Visible = True
@@ -967,7 +968,7 @@ Partial Friend Class Scegli_sedeGm
         sql = sql + vbCrLf & " sum(Importodepositi-Importoprelievi) as incassi, "
         sql = sql + vbCrLf & " sum(eurodepositi-europrelievi) as incassiEuro "
         sql = sql + vbCrLf & " from partitadoppia inner join progetti on progetti.id=partitadoppia.idprogettorendiconto"
-        sql = sql + vbCrLf & " where partitadoppia.idconto = " & F_ContoInviiTraloco()
+        sql = sql + vbCrLf & " where partitadoppia.idconto = " & IIf(IsNothing.IsNt(F_ContoInviiTraloco()), "NULL", F_ContoInviiTraloco())
 
         sql = sql + vbCrLf & " and (idsedecompetenza=  " & F_sede & ")"
         sql = sql + vbCrLf & " and datatransazione between  "
@@ -1070,14 +1071,17 @@ Partial Friend Class Scegli_sedeGm
 
         sql = sql + vbCrLf & " where "
         sql = sql + vbCrLf & "   ("
-        ' When F_AvereIntroitiDonor is set and differs from Id_ContoIntroiti, F_DareIntroitiDonor
-        ' and F_AvereIntroitiLocoDonor join it in the account list. Otherwise only
-        ' F_AvereIntroitiDonor opens the list.
+        ' F_AvereIntroitiDonor opens the account list. When it is set and differs from
+        ' Id_ContoIntroiti, F_DareIntroitiDonor and F_AvereIntroitiLocoDonor join it when set.
         If Not Id_ContoIntroiti() = F_AvereIntroitiDonor() And Not IsNothing.IsNt(F_AvereIntroitiDonor()) Then
-            sql = sql + vbCrLf & "  p.idconto = " & F_DareIntroitiDonor()
+            sql = sql + vbCrLf & "  p.idconto = " & F_AvereIntroitiDonor()
 
-            sql = sql + vbCrLf & " or  p.idconto = " & F_AvereIntroitiDonor()
-            sql = sql + vbCrLf & " or  p.idconto = " & F_AvereIntroitiLocoDonor()
+            If Not IsNothing.IsNt(F_DareIntroitiDonor()) Then
+                sql = sql + vbCrLf & " or  p.idconto = " & F_DareIntroitiDonor()
+            End If
+            If Not IsNothing.IsNt(F_AvereIntroitiLocoDonor()) Then
+                sql = sql + vbCrLf & " or  p.idconto = " & F_AvereIntroitiLocoDonor()
+            End If
         Else
             sql = sql + vbCrLf & "  p.idconto = " & F_AvereIntroitiDonor()
 
@@ -1108,8 +1112,8 @@ Partial Friend Class Scegli_sedeGm
         sql = sql & StringaData(DateSerial(Year(Datafine.Text), 1, 1))
         sql = sql + vbCrLf & " AND " & StringaData(CDate(Datafine.Text))
 
-        ' A non-empty Id_Progetto narrows this sheet to a single project. It carries over from an
-        ' earlier run in the same way as for ExpInvioFondi.
+        ' A non-empty Id_Progetto narrows this sheet to a single project. As for ExpInvioFondi, it
+        ' holds the value from before the click.
         If Not IsNothing.IsNt(Id_Progetto) Then
             sql = sql + vbCrLf & " and  "
             sql = sql + vbCrLf & " p.idprogettorendiconto = " & Id_Progetto
@@ -1157,7 +1161,7 @@ Partial Friend Class Scegli_sedeGm
             .Shadow = False
             .Underline = Microsoft.Office.Interop.Excel.XlUnderlineStyle.xlUnderlineStyleNone
         End With
-        MyXl.Application.Cells(i, 10).Value = "Conto"
+        MyXl.Application.Cells(3, 10).Value = "Conto"
         rrcd1.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
         i = 3
@@ -1173,8 +1177,8 @@ Partial Friend Class Scegli_sedeGm
             MyXl.Application.Cells(i, 6).Value = rrcd1.Fields("importoprelievi").Value
             MyXl.Application.Cells(i, 7).Value = rrcd1.Fields("eurodepositi").Value
             MyXl.Application.Cells(i, 8).Value = rrcd1.Fields("europrelievi").Value
-            ApriDbSede.Stringa = "=IF(G" & i & "+H" & i & ">0;(E" & i & "+F" & i & ")/(G" & i & "+H" & i & ");0)"
             ApriDbSede.Stringa = "=(E" & i & "+F" & i & ")/(G" & i & "+H" & i & ")"
+            ApriDbSede.Stringa = "=IF(G" & i & "+H" & i & ">0;(E" & i & "+F" & i & ")/(G" & i & "+H" & i & ");0)"
             MyXl.Application.Cells(i, 9).Value = ApriDbSede.Stringa
             MyXl.Application.Cells(i, 10).Value = rrcd1.Fields("ContoReport").Value
             xlSheet.Range("A" & i & ":" & "N" & i).Select()
@@ -1355,10 +1359,8 @@ Partial Friend Class Scegli_sedeGm
             MyXl.Application.Cells(1, 1).Select()
             NumFoglioDati = MyXl.Application.Sheets.Count
 
-            ' From here on, On Error Resume Next replaces the ripeti handler for the rest of the
-            ' method. Any later failure, such as a rejected sheet name or a failing export, is
-            ' skipped without a message.
-            On Error Resume Next
+            ' Failures here go to the ripeti handler, which shows the message and goes on.
+            On Error GoTo ripeti
             With MyXl.Application.ActiveWorkbook
                 wksSheetByIndex = MyXl.Application.Worksheets(NumFoglioDati)
                 wksSheetByName = MyXl.Application.Worksheets(NumFoglioDati)
@@ -1400,15 +1402,21 @@ Partial Friend Class Scegli_sedeGm
             End If
 
             ApriDbSede.Stringa = Controlla_stringa_spazio(ApriDbSede.Stringa)
-            ' Excel rejects ":" in sheet names. The other characters it rejects (\ / ? * [ ]) are
-            ' kept and make the rename below fail.
+            ' Excel rejects ":" and the characters \ / ? * [ ] in sheet names, so they are removed.
             ApriDbSede.Stringa = Replace(ApriDbSede.Stringa, ":", "")
+            ApriDbSede.Stringa = Replace(ApriDbSede.Stringa, "\", "")
+            ApriDbSede.Stringa = Replace(ApriDbSede.Stringa, "/", "")
+            ApriDbSede.Stringa = Replace(ApriDbSede.Stringa, "?", "")
+            ApriDbSede.Stringa = Replace(ApriDbSede.Stringa, "*", "")
+            ApriDbSede.Stringa = Replace(ApriDbSede.Stringa, "[", "")
+            ApriDbSede.Stringa = Replace(ApriDbSede.Stringa, "]", "")
             On Error Resume Next
             Call FocusSheet(UltimoSheet)
             ' The rename fails if another sheet already has this name, for instance when two
             ' titles share their first 31 characters after prefixing. Under On Error Resume Next
             ' the new sheet then keeps its default name.
             MyXl.ActiveSheet.Name = Mid(ApriDbSede.Stringa, 1, 31)
+            On Error GoTo ripeti
             ApriDbSede.Stringa = Mid(ApriDbSede.Stringa, 1, 31)
             Call FocusSheet(ApriDbSede.Stringa)
 
@@ -1426,8 +1434,8 @@ Partial Friend Class Scegli_sedeGm
             MyXl.Application.ActiveSheet.Paste()
             MyXl.Application.ActiveWindow.Zoom = 75
 
-            ' Id_Progetto holds the project being exported. After the loop it keeps the last
-            ' project's id.
+            ' Id_Progetto holds the project being exported. Its earlier value is restored after
+            ' the recoveries export.
             Id_Progetto = rrcd1.Fields("id").Value
             Call PerExcel_Previsionali.EsportaPrevisionaleProgettoGM(ApriDbSede.Stringa, True)
 
@@ -1436,6 +1444,7 @@ Partial Friend Class Scegli_sedeGm
         rrcd1.Close()
 
         Call ExpRecuperi(AnnoPrev, 0, F_sede)
+        Id_Progetto = IdProgettoPrec
         MyXl.Application.Calculate()
         MyXl.Application.Calculate()
         MyXl.Application.Visible = False
