@@ -11,6 +11,8 @@ Friend Class Scegli_sede_Pd
         End If
         C_SedeCompetenza = DCSede.SelectedValue
         DCSede.Text = DCSede.GetItemText(DCSede.SelectedItem)
+        DataInizio.Text = ""
+        Data_report.Text = ""
         DataInizio.Focus()
     End Sub
     Private Sub DCSede_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles DCSede.KeyPress
@@ -89,11 +91,10 @@ Friend Class Scegli_sede_Pd
 
             Crea_Excel_PD((TblInput))
 
+            MyXl.Application.Visible = False
+            NomeFile = "Contabilità" & DCSede.Text
+            SalvaXls(NomeFile)
         End If
-
-        MyXl.Application.Visible = False
-        NomeFile = "Contabilità" & DCSede.Text
-        SalvaXls(NomeFile)
     End Sub
 
     Private Sub DataInizio_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DataInizio.Enter
@@ -118,7 +119,7 @@ Friend Class Scegli_sede_Pd
         rrcd1.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If Not rrcd1.EOF Then
             If Not IsNothing.IsNt(rrcd1.Fields("iddatestart").Value) Then
-                DataInizio.Text = rrcd1.Fields("iddatestart").Value
+                If IsNothing.IsNt(DataInizio.Text) Then DataInizio.Text = rrcd1.Fields("iddatestart").Value
             Else
                 MsgBox(S_NoRcd)
                 Close_rrcd()
@@ -126,7 +127,7 @@ Friend Class Scegli_sede_Pd
             End If
 
             If Not IsNothing.IsNt(rrcd1.Fields("IdDateProroga").Value) Then
-                Data_report.Text = rrcd1.Fields("IdDateProroga").Value
+                If IsNothing.IsNt(Data_report.Text) Then Data_report.Text = rrcd1.Fields("IdDateProroga").Value
             End If
         End If
 
