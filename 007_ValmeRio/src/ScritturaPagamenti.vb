@@ -22,9 +22,6 @@ Module ScritturaPagamenti
             .R10E = FormatIntZero(Day(rrcdPag.Fields("DataValuta").Value), 2, "0") & FormatIntZero(Month(rrcdPag.Fields("DataValuta").Value), 2, "0") _
             & Right(FormatIntZero(Year(rrcdPag.Fields("DataValuta").Value), 4, "0"), 2)
             .R10F = "48000"
-            ' From here on, a failing step is skipped and the routine goes on. Any field not yet
-            ' reassigned keeps the value from the previous payment.
-            On Error Resume Next
             rrcdPag.Fields("ImportoPagamento").Value = Math.Round(rrcdPag.Fields("ImportoPagamento").Value, 2)
             ' The amount is written in cents: it is rounded to two decimals, then any fraction is
             ' dropped. For example, 1234.5 becomes 123450, which is padded to "0000000123450".
@@ -37,6 +34,9 @@ Module ScritturaPagamenti
             .R10M = rrcdPag.Fields("MioCCorrente").Value
             .R10N = FormatIntZero(rrcdPag.Fields("Abi").Value, 5, "0")
             .R10O = FormatIntZero(rrcdPag.Fields("Cab").Value, 5, "0")
+            ' From here on, a failing step is skipped and the routine goes on. Any field not yet
+            ' reassigned keeps the value from the previous payment.
+            On Error Resume Next
             .R10P = Space(12)
             .R10T = rrcdPag.Fields("CodiceSia").Value
             .R10U = "0"
@@ -77,7 +77,6 @@ Module ScritturaPagamenti
         End With
     End Sub
     Sub CaricaTI20(ByVal NumeroPagamentoDistinta As Integer)
-        On Error Resume Next
         With TPG20
             .R20A = Space(1)
             .R20B = "20"
@@ -205,6 +204,7 @@ Module ScritturaPagamenti
             Stringa = FillR(Stringa, 25)
             .R40E = Stringa
 
+            Banca = ""
             If Not IsDBNull(rrcdPag.Fields("Banca").Value) Then
                 Banca = rrcdPag.Fields("Banca").Value
             End If
