@@ -185,6 +185,7 @@ Module ScritturaPagamentiEstero
             Else
                 Dim imv As Decimal = rrcdPag!ImportoPagamentoVal
                 Stringa = CStr(imv)
+                Stringa = FillL(Stringa, 18)
                 .ImpPagP1 = Stringa.ToCharArray
 
                 Dim ID As Double = rrcdPag!IdValutaB
@@ -197,7 +198,6 @@ Module ScritturaPagamentiEstero
             Dim CValutaOr As String = StringaValuta(IdVal)
             Dim Valuta As String = CValutaOr
             Valuta = Left(Valuta, 3)
-            .CurrPagP1 = Valuta.ToCharArray
 
 
             ' The CUX qualifier "2" and the debit-account currency are set only when the debit
@@ -211,7 +211,7 @@ Module ScritturaPagamentiEstero
                 Dim CValutaOR1 As String = StringaValuta(id1)
                 Dim ValutaDeb As String = CValutaOR1
                 Valuta = Left(ValutaDeb, 3)
-                .CurrCCDebitoP1 = ValutaDeb.ToCharArray
+                .CurrCCDebitoP1 = Valuta.ToCharArray
 
             Else
                 .CUX_67P1 = Space(3).ToCharArray
@@ -325,7 +325,7 @@ Module ScritturaPagamentiEstero
             .TipoRP4 = "P4".ToCharArray
             .NrProgrP4 = FormatIntZero(NumeroPagamentoDistinta, 7, "0").ToCharArray
             Stringa = "OY"
-            Stringa = FillL(Stringa, 3)
+            Stringa = FillR(Stringa, 3)
             .ViaBenP4 = Stringa.ToCharArray
 
             .NomeSocP4 = NomeSocBEn.ToCharArray
@@ -496,26 +496,26 @@ Module ScritturaPagamentiEstero
                 .Fill1P9 = Space(1).ToCharArray
                 .TipoRP9 = "P9".ToCharArray
 
-                .NrProgrP9 = FormatIntZero(NumeroPagamentoDistinta, 9, "0").ToCharArray
+                .NrProgrP9 = FormatIntZero(NumeroPagamentoDistinta, 7, "0").ToCharArray
                 .Fixed1P9 = "ZZ".ToCharArray
                 .Fixed2P9 = "RA".ToCharArray
                 .FTX_4451P9 = "REG".ToCharArray
 
                 Dim Data As String = ""
                 ' A null date leaves the date field empty rather than blank-filled.
-                If Not (IsDBNull(rrcdPag!DataDocCVS)) Then
-                    Data = FormatIntZero(Year(rrcdPag!DataDocCVS), 4, "0") & FormatIntZero(Month(rrcdPag!DataDocCVS), 2, "0") & FormatIntZero(Day(rrcdPag!DataDocCVS), 2, "0")
+                If Not (IsDBNull(rrcd30!DataDocCVS)) Then
+                    Data = FormatIntZero(Year(rrcd30!DataDocCVS), 4, "0") & FormatIntZero(Month(rrcd30!DataDocCVS), 2, "0") & FormatIntZero(Day(rrcd30!DataDocCVS), 2, "0")
                 End If
                 .DataDoc1P9 = Data.ToCharArray
                 Data = ""
-                If Not (IsDBNull(rrcdPag!DataDogana)) Then
-                    Data = FormatIntZero(Year(rrcdPag!DataDogana), 4, "0") & FormatIntZero(Month(rrcdPag!DataDogana), 2, "0") & FormatIntZero(Day(rrcdPag!DataDogana), 2, "0")
+                If Not (IsDBNull(rrcd30!DataDogana)) Then
+                    Data = FormatIntZero(Year(rrcd30!DataDogana), 4, "0") & FormatIntZero(Month(rrcd30!DataDogana), 2, "0") & FormatIntZero(Day(rrcd30!DataDogana), 2, "0")
                 End If
                 .DataDoganaP9 = Data.ToCharArray
 
                 Dim TariffaDog As String = ""
-                If Not (IsDBNull(rrcdPag!TariffaDog)) Then
-                    TariffaDog = LTrim(Left(rrcdPag!TariffaDog, 7))
+                If Not (IsDBNull(rrcd30!TariffaDog)) Then
+                    TariffaDog = LTrim(Left(rrcd30!TariffaDog, 7))
                 End If
                 TariffaDog = FillR(TariffaDog, 7)
                 .TariffaDogP9 = TariffaDog.ToCharArray
@@ -523,25 +523,25 @@ Module ScritturaPagamentiEstero
 
                 Dim NumCVS As String = ""
 
-                If Not (IsDBNull(rrcdPag!NumCVS)) Then
-                    NumCVS = LTrim(Left(rrcdPag!NumCVS, 12))
+                If Not (IsDBNull(rrcd30!NumCVS)) Then
+                    NumCVS = LTrim(Left(rrcd30!NumCVS, 12))
                 End If
                 NumCVS = FillR(NumCVS, 12)
                 .NumCVSP9 = NumCVS.ToCharArray
 
                 Dim BancaCVS As String = ""
 
-                If Not (IsDBNull(rrcdPag!BancaCVS)) Then
-                    BancaCVS = LTrim(Left(rrcdPag!BancaCVS, 5))
+                If Not (IsDBNull(rrcd30!BancaCVS)) Then
+                    BancaCVS = LTrim(Left(rrcd30!BancaCVS, 5))
                 End If
                 BancaCVS = FillR(BancaCVS, 5)
-                .BancaCVSP9 = (RTrim(Left(rrcdPag!BancaCVS, 5))).ToCharArray
+                .BancaCVSP9 = BancaCVS.ToCharArray
 
 
                 Dim CausValuta As String = ""
 
-                If Not (IsDBNull(rrcdPag!CausCVS)) Then
-                    CausValuta = LTrim(Left(rrcdPag!CausCVS, 5))
+                If Not (IsDBNull(rrcd30!CausCVS)) Then
+                    CausValuta = LTrim(Left(rrcd30!CausCVS, 5))
                 End If
                 CausValuta = FillR(CausValuta, 5)
                 .CausValutaP9 = CausValuta.ToCharArray
@@ -549,8 +549,8 @@ Module ScritturaPagamentiEstero
 
                 Dim ImpScarico As String = ""
 
-                If Not (IsDBNull(rrcdPag!ImpScaricoCVS)) Then
-                    ImpScarico = CStr(rrcdPag!ImpScaricoCVS)
+                If Not (IsDBNull(rrcd30!ImpScaricoCVS)) Then
+                    ImpScarico = CStr(rrcd30!ImpScaricoCVS)
                 End If
                 ImpScarico = FillL(ImpScarico, 18)
                 .ImpScaricoValP9 = ImpScarico.ToCharArray
@@ -558,8 +558,8 @@ Module ScritturaPagamentiEstero
 
                 Dim IndDec As String = ""
 
-                If Not (IsDBNull(rrcdPag!IndDechiarazione)) Then
-                    IndDec = rrcdPag!IndDechiarazione
+                If Not (IsDBNull(rrcd30!IndDechiarazione)) Then
+                    IndDec = rrcd30!IndDechiarazione
                 End If
 
                 ' S, Y and D all become "D". Anything else, including an empty value, becomes "N".
@@ -577,8 +577,8 @@ Module ScritturaPagamentiEstero
 
 
                 Dim TipoResa As String = ""
-                If Not (IsDBNull(rrcdPag!TipoResa)) Then
-                    TipoResa = rrcdPag!TipoResa
+                If Not (IsDBNull(rrcd30!TipoResa)) Then
+                    TipoResa = rrcd30!TipoResa
                 End If
 
                 If Not (IsNt(TipoResa)) Then
@@ -589,16 +589,16 @@ Module ScritturaPagamentiEstero
 
 
                 Dim SpeseCif As String = ""
-                If Not (IsDBNull(rrcdPag!SpeseCif)) Then
-                    SpeseCif = rrcdPag!SpeseCif
+                If Not (IsDBNull(rrcd30!SpeseCif)) Then
+                    SpeseCif = rrcd30!SpeseCif
                 End If
 
                 SpeseCif = FillL(SpeseCif, 18)
                 .SpeseCifP9 = SpeseCif.ToCharArray
 
                 Dim PaeseBen As String = ""
-                If Not (IsDBNull(rrcdPag!PaeseBen)) Then
-                    PaeseBen = rrcdPag!PaeseBen
+                If Not (IsDBNull(rrcd30!PaeseBen)) Then
+                    PaeseBen = rrcd30!PaeseBen
                 End If
 
                 ' The beneficiary country is brought to 3 characters with FillL, the same routine
