@@ -257,9 +257,10 @@ Module ScritturaPagamento
                     ScritturaRiba.Riga = ScritturaRiba.Riga & New String(.R10N)
                     ScritturaRiba.Riga = ScritturaRiba.Riga & New String(.R10O)
                     ScritturaRiba.Riga = ScritturaRiba.Riga & New String(.R10P)
-                    ScritturaRiba.Riga = ScritturaRiba.Riga & New String(.R10T)
+                    ScritturaRiba.Riga = ScritturaRiba.Riga & New String(.R10V)
                     ScritturaRiba.Riga = ScritturaRiba.Riga & New String(.R10U)
                     ScritturaRiba.Riga = ScritturaRiba.Riga & New String(.R10Q)
+                    ScritturaRiba.Riga = ScritturaRiba.Riga & New String(.R10T)
                     ScritturaRiba.Riga = ScritturaRiba.Riga & New String(.R10S)
                     ScritturaRiba.Riga = ScritturaRiba.Riga & New String(.R10R)
 
@@ -423,7 +424,7 @@ Module ScritturaPagamento
 
         Abi = Nothing
 
-        If IsNt(Id_banca) = True Then Exit Function
+        If IsNt(C_banca) = True Then Exit Function
 
         Rs = New Recordset
         ' Only the first row returned is read. Any further rows with the same idconto are ignored.
