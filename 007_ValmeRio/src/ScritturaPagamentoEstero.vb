@@ -603,8 +603,8 @@ Module ScritturaPagamentoEstero
 
 
     ''' <summary>
-    ''' Payer account detail record. The "TPGEP6" case joins these fields in declaration order, so
-    ''' the line length is the sum of the SizeConst values below.
+    ''' Payer account detail record. The "TPGEP6" case joins these fields in declaration order, then
+    ''' pads positions 075-120 with blanks so the line is 120 chars.
     ''' </summary>
     <StructLayout(LayoutKind.Sequential)>
     Structure TPGEP6R
@@ -1257,7 +1257,8 @@ Module ScritturaPagamentoEstero
                 End With
 
 
-            ' Payer account line. Its length equals the sum of the TPGEP6R field widths.
+            ' Payer account line. The TPGEP6R fields fill positions 1-74; the rest is padded with
+            ' blanks to 120.
             Case "TPGEP6"
                 With TPGEP6
 
@@ -1271,6 +1272,7 @@ Module ScritturaPagamentoEstero
                     ScritturaRiba.Riga += New String(.CTA_3139P6)
                     ScritturaRiba.Riga += New String(.CTA_3413P6)
                     ScritturaRiba.Riga += New String(.CTA_3412P6)
+                    ScritturaRiba.Riga = ScritturaRiba.Riga.PadRight(120)
 
 
                     GestioneTxt.AggiungiTesto(ScritturaRiba.Riga)
