@@ -187,9 +187,9 @@ Module ScritturaRiba
         If Dir(Percorso) <> "" Then
             Kill(Percorso)
         End If
-        ' This StreamWriter constructor writes UTF-8. A character outside ASCII takes more than
-        ' one byte, so a 120-character record then becomes longer than 120 bytes on disk.
-        RibaT = New System.IO.StreamWriter(Percorso)
+        ' This StreamWriter writes ASCII, one byte per character, so a 120-character record is
+        ' 120 bytes on disk. A character outside ASCII is written as a single replacement byte.
+        RibaT = New System.IO.StreamWriter(Percorso, False, System.Text.Encoding.ASCII)
     End Sub
     Public Sub ModificaRiba(ByRef Percorso As String)
 
