@@ -44,6 +44,7 @@ Friend Class Settori
         End If
         ' Id_settore is 0 after load and after each save; only a grid double-click gives it a row
         ' id, which sends the save to the update branch instead of AddNew.
+        On Error GoTo ErrSalvataggio
         If IsNothing.IsNt(Id_settore) Then
 			sql = "select * from settori "
 			rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
@@ -61,6 +62,13 @@ Friend Class Settori
 		On Error Resume Next
 		
 		Ridimensiona()
+		Exit Sub
+
+ErrSalvataggio:
+		If rrcd1.State <> 0 AndAlso rrcd1.EditMode <> 0 Then rrcd1.CancelUpdate()
+		Close_rrcd()
+		MsgBox(Err.Description)
+		ApriDbSede.Errore = True
 	End Sub
 	
 	Private Sub Settori_FormClosed(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
