@@ -17,6 +17,7 @@ Module SincronizzaBudgetDaLoco
         TblInput = "select * from progetti where   id > 10000001 "
         ' The bound is strict, so project 10000001 itself is not imported.
         rrcd2.Open(TblInput, cn_Synchro, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+        Try
         Do While rrcd2.EOF = False
             Dim campo_id As ADODB.Field
 
@@ -25,7 +26,9 @@ Module SincronizzaBudgetDaLoco
 
             rrcd2.MoveNext()
         Loop
-        rrcd2.Close()
+        Finally
+            rrcd2.Close()
+        End Try
 
     End Sub
 
