@@ -11,7 +11,7 @@ Public Class SitgenCaDC
     ''' </summary>
     Dim C_Conto As Double
     ''' <summary>
-    ''' ID of the row last double-clicked; it is not cleared after a save.
+    ''' ID of the row last double-clicked; 0 after a save.
     ''' </summary>
     Dim C_Riga As Integer
     Dim Command02 As New SqlCommand
@@ -21,6 +21,7 @@ Public Class SitgenCaDC
         ' Only a row with a value in the hidden ID column is loaded.
         If Not IsNt(DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells(0).Value) Then
             C_Riga = DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("ID").Value
+            C_Conto = 0
             ' From here on a failing assignment is skipped and execution continues with the next
             ' line.
             On Error Resume Next
@@ -90,7 +91,7 @@ Public Class SitgenCaDC
                 sql = sql & vbCrLf & " OR NomeConto like '%" & Replace(DCBItem1.Text, "'", "''") & "%'"
                 sql = sql & vbCrLf & " )"
 
-                TblInput = TblInput & " and not exists (select idconto from tipoanagrafica where idconto = P.idconto)"
+                sql = sql & vbCrLf & " and not exists (select idconto from tipoanagrafica where idconto = P.idconto)"
 
                 sql = sql & vbCrLf & " order by P.NomeConto + ' ' + P.Contoreport"
                 CaricaCB(DCBItem1, sql, "nomeconto", "IdConto")
@@ -119,7 +120,7 @@ Public Class SitgenCaDC
             sql = sql & vbCrLf & " OR P.IDConto =  " & F_ContoInviiTraloco
             sql = sql & vbCrLf & " OR P.IDConto =  " & Id_ContoIntroiti()
             sql = sql & vbCrLf & " ) "
-            TblInput = TblInput & " and not exists (select idconto from tipoanagrafica where idconto = P.idconto)"
+            sql = sql & vbCrLf & " and not exists (select idconto from tipoanagrafica where idconto = P.idconto)"
 
             sql = sql & vbCrLf & " order by  P.NomeConto + ' ' + P.Contoreport"
             CaricaCB(DCBItem1, sql, "nomeconto", "IdConto")
@@ -145,9 +146,8 @@ Public Class SitgenCaDC
         sql = sql & vbCrLf & " FROM        conti AS P "
         sql = sql & vbCrLf & " where  "
         sql = sql & vbCrLf & " (IdProgetto = 10000001)"
-        ' Only codes ending in ".0" are excluded here, so "4.00" is listed at load but drops out
-        ' after F8 or F9.
-        sql = sql & vbCrLf & " and  not  (contoreport  Like '%" & NomeConto & "')"
+        ' Codes ending in .0, .00, .000 and .0000 are excluded here, as in the F8 and F9 lists.
+        sql = sql & vbCrLf & " and  not  (contoreport  Like '%" & NomeConto & "' OR contoreport Like '%" & NomeConto & "0' OR contoreport Like '%" & NomeConto & "00' OR contoreport Like '%" & NomeConto & "000')"
         ' Accounts linked in tipoanagrafica are not offered.
         sql = sql & vbCrLf & " and not exists (select idconto from tipoanagrafica where idconto = P.idconto)"
 
@@ -252,16 +252,19 @@ Public Class SitgenCaDC
 	Private Sub Command8_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command8.Click
         Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
         If IsNt(C_Riga) Then
+            Me.Cursor = System.Windows.Forms.Cursors.Default
             Exit Sub
         End If
 
         ' The pessimistic keyset lock holds the row while idconto and idconto1 are rewritten.
+        On Error GoTo Rilascia
         rrcd1.Open("Select * from TabellaContiUtiliTransfersHq where id = " & C_Riga, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic, -1)
         rrcd1!idconto = C_Conto
         ' This reads back the idconto just assigned, so it must come after that line.
         rrcd1!idconto1 = Conto_Collegato(rrcd1!idconto)
         rrcd1.Update()
         rrcd1.Close()
+        C_Riga = 0
         C_Conto = 0
         descrizione.Text = ""
         DCBItem1.Text = ""
@@ -269,6 +272,15 @@ Public Class SitgenCaDC
         Ridimensiona_TabDC()
         On Error Resume Next
         Me.Cursor = System.Windows.Forms.Cursors.Default
+        Exit Sub
+Rilascia:
+        Dim Errore As Exception = Err.GetException()
+        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        Me.Cursor = System.Windows.Forms.Cursors.Default
+        Throw Errore
     End Sub
 	
 	Private Sub CommandClose_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CommandClose.Click
