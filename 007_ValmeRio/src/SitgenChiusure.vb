@@ -20,7 +20,8 @@ Public Class SitgenChiusure
 		C_Riga = DataGrid2.Rows(myIndex02).Cells("ID").Value
 		
 		' Errors below are skipped. A row whose idconto is null cannot be assigned to the Double,
-		' so C_Conto keeps its previous value.
+		' so C_Conto stays 0.
+		C_Conto = 0
 		On Error Resume Next
 		descrizione.Text = DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("Description").Value
 		C_Conto = DataGrid2.Rows(myIndex02).Cells("idconto").Value
@@ -85,7 +86,7 @@ Public Class SitgenChiusure
 				sql = sql & vbCrLf & " ContoReport like '%" & Replace(DCBItem1.Text, "'", "''") & "%'"
 				sql = sql & vbCrLf & " OR NomeConto like '%" & Replace(DCBItem1.Text, "'", "''") & "%'"
 				sql = sql & vbCrLf & " )"
-				TblInput = TblInput & " and not exists (select idconto from tipoanagrafica where idconto = P.idconto)"
+				sql = sql & vbCrLf & " and not exists (select idconto from tipoanagrafica where idconto = P.idconto)"
 				sql = sql & vbCrLf & " order by P.NomeConto + ' ' + P.Contoreport"
 				
 				CaricaCB(DCBItem1, sql, "nomeconto", "IdConto")
@@ -114,7 +115,7 @@ Public Class SitgenChiusure
 			sql = sql & vbCrLf & " OR P.IDConto =  " & F_ContoCompensazioni()
 			sql = sql & vbCrLf & " OR P.IDConto =  " & F_ContoInviiTraloco()
 			sql = sql & vbCrLf & " ) "
-			TblInput = TblInput & " and not exists (select idconto from tipoanagrafica where idconto = P.idconto)"
+			sql = sql & vbCrLf & " and not exists (select idconto from tipoanagrafica where idconto = P.idconto)"
 			sql = sql & vbCrLf & " order by  P.NomeConto + ' ' + P.Contoreport"
 			
 			CaricaCB(DCBItem1, sql, "nomeconto", "IdConto")
@@ -145,9 +146,8 @@ Public Class SitgenChiusure
         sql = sql & vbCrLf & " FROM        conti AS P "
         sql = sql & vbCrLf & " where  "
         sql = sql & vbCrLf & " (IdProgetto = 10000001)"
-        ' Only codes ending exactly in .0 are dropped here. The F8 and F9 lists also drop .00,
-        ' .000 and .0000, so a code such as 4.00 is listed on load but not after F8.
-        sql = sql & vbCrLf & " and  not  (contoreport  Like '%" & F & "')"
+        ' Codes ending in .0, .00, .000 and .0000 are dropped here, as in the F8 and F9 lists.
+        sql = sql & vbCrLf & " and  not  (contoreport  Like '%" & F & "' OR contoreport Like '%" & F & "0' OR contoreport Like '%" & F & "00' OR contoreport Like '%" & F & "000')"
         sql = sql & vbCrLf & " and not exists (select idconto from tipoanagrafica where idconto = P.idconto)"
         sql = sql & vbCrLf & " and NOT ("
         sql = sql & vbCrLf & " P.IDConto =  " & F_ContoInvii()
@@ -260,9 +260,11 @@ Public Class SitgenChiusure
 		
 		' C_Riga is set only by double-clicking a grid row.
 		If IsNt(C_Riga) Then
+			Me.Cursor = System.Windows.Forms.Cursors.Default
 			Exit Sub
 		Else
 			
+			On Error GoTo Rilascia
 			rrcd1.Open("Select * from TabellaContiUtiliTransfersHq where id = " & C_Riga, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 			
 			rrcd1.Fields("idconto").Value = C_Conto
@@ -275,8 +277,8 @@ Public Class SitgenChiusure
 			rrcd1.Close()
 		End If
 		
-		' C_Riga is not reset, so a second save without a new double-click writes to the same row
-		' again.
+		' C_Riga is reset, so a second save needs a new double-click on a row.
+		C_Riga = 0
 		C_Conto = 0
 		descrizione.Text = ""
 		DCBItem1.Text = ""
@@ -285,7 +287,15 @@ Public Class SitgenChiusure
 		
 		On Error Resume Next
 		Me.Cursor = System.Windows.Forms.Cursors.Default
-		
+		Exit Sub
+Rilascia:
+		Dim Errore As Exception = Err.GetException()
+		If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
+			If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+			rrcd1.Close()
+		End If
+		Me.Cursor = System.Windows.Forms.Cursors.Default
+		Throw Errore
 	End Sub
 	
 	Private Sub CommandClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CommandClose.Click
