@@ -21,7 +21,8 @@ Public Class SitgenChiusureBil
         If Not IsNt(DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells(0).Value) Then
             C_Riga = DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("ID").Value
             ' From here on, errors are skipped. If a row has no linked account, reading idconto
-            ' can fail, and then C_Conto keeps its previous value.
+            ' can fail, and then C_Conto stays 0.
+            C_Conto = 0
             On Error Resume Next
 
             descrizione.Text = DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("Description").Value
@@ -141,7 +142,7 @@ Public Class SitgenChiusureBil
         sql = sql & vbNewLine & " FROM        conti AS P "
         sql = sql & vbNewLine & " where  "
         sql = sql & vbNewLine & " (IdProgetto = 10000001)"
-        sql = sql & vbNewLine & " and  not  (contoreport  Like '%" & Conto & "')"
+        sql = sql & vbNewLine & " and  not  (contoreport  Like '%" & Conto & "' OR contoreport Like '%" & Conto & "0' OR contoreport Like '%" & Conto & "00' OR contoreport Like '%" & Conto & "000')"
         sql = sql & vbNewLine & " and not exists (select idconto from tipoanagrafica where idconto = P.idconto)"
 
         sql = sql & " ORDER BY "
@@ -240,6 +241,7 @@ Public Class SitgenChiusureBil
         ' The row is opened with a keyset cursor and a pessimistic lock, so it stays locked until
         ' Close.
         rrcd1.Open("Select * from tabellacontiutili where id = " & C_Riga, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+        On Error GoTo Rilascia
 
         rrcd1.Fields("idconto").Value = C_Conto
         ' This must come after idconto is set, because the linked group is worked out from the
@@ -248,10 +250,12 @@ Public Class SitgenChiusureBil
 
 
         rrcd1.Update()
+        On Error GoTo 0
 
 
         rrcd1.Close()
         ' The selection is cleared so the next save needs a new choice.
+        C_Riga = 0
         C_Conto = 0
         descrizione.Text = ""
         DCBItem1.Text = ""
@@ -260,6 +264,13 @@ Public Class SitgenChiusureBil
         On Error Resume Next
 
         Me.Cursor = Cursors.Default
+        Exit Sub
+Rilascia:
+        Dim Errore As Exception = Err.GetException()
+        If rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+        rrcd1.Close()
+        Me.Cursor = Cursors.Default
+        Throw Errore
     End Sub
 
     Private Sub CommandClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CommandClose.Click
