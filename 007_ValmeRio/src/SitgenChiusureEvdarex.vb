@@ -13,6 +13,7 @@ Public Class SitgenChiusureEvdarex
         If Not IsNt(DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells(0).Value) Then
 
             C_Riga = DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("ID").Value
+            C_Conto = 0
 
             ' From here on, a failing assignment, such as a row whose idconto is still empty,
             ' is skipped and the next statement runs.
@@ -130,9 +131,8 @@ Public Class SitgenChiusureEvdarex
         sql = sql & vbCrLf & " FROM        conti AS P "
         sql = sql & vbCrLf & " where  "
         sql = sql & vbCrLf & " (IdProgetto = 10000001)"
-        ' On load only report codes ending in ".0" are excluded. The F8/F9 lists also exclude
-        ' ".00" to ".0000", so the first list can be longer.
-        sql = sql & vbCrLf & " and  not  (contoreport  Like '%" & ContoContabilita & "')"
+        ' On load report codes ending in ".0" to ".0000" are excluded, as in the F8/F9 lists.
+        sql = sql & vbCrLf & " and  not  (contoreport  Like '%" & ContoContabilita & "' OR contoreport Like '%" & ContoContabilita & "0' OR contoreport Like '%" & ContoContabilita & "00' OR contoreport Like '%" & ContoContabilita & "000')"
         sql = sql & vbCrLf & " and not exists (select idconto from tipoanagrafica where idconto = P.idconto)"
 
         sql = sql & " ORDER BY "
@@ -261,11 +261,12 @@ Public Class SitgenChiusureEvdarex
 
     Private Sub Command8_Click(sender As Object, e As EventArgs) Handles Command8.Click
 
-        Cursor = Cursors.WaitCursor
-
         ' C_Riga is set only by double-clicking a grid row.
         If IsNt(C_Riga) Then Exit Sub
 
+        Cursor = Cursors.WaitCursor
+
+        On Error GoTo Rilascia
         rrcd1.Open("Select * from tabellacontiutili where id = " & C_Riga, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         rrcd1("idconto").Value = C_Conto
@@ -276,6 +277,7 @@ Public Class SitgenChiusureEvdarex
         rrcd1.Close()
 
         ' Clears the choice so the next save needs a new row and account.
+        C_Riga = 0
         C_Conto = 0
         descrizione.Text = ""
         DCBItem1.Text = ""
@@ -285,7 +287,15 @@ Public Class SitgenChiusureEvdarex
 
         On Error Resume Next
         Cursor = Cursors.Default
-
+        Exit Sub
+Rilascia:
+        Dim Errore As Exception = Err.GetException()
+        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        Cursor = Cursors.Default
+        Throw Errore
     End Sub
 
     Private Sub CommandClose_Click(sender As Object, e As EventArgs) Handles CommandClose.Click
