@@ -13,8 +13,9 @@ Public Class SitgenChiusureVellalor
 
         C_Riga = DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("ID").Value
 
-        ' From here a failing read is skipped and leaves the earlier value. C_Riga above is read
-        ' before this line, so a missing ID column still raises an error.
+        ' From here a failing read is skipped; a null IdGruppo leaves C_Gruppo at 0. C_Riga above is
+        ' read before this line, so a missing ID column still raises an error.
+        C_Gruppo = 0
         On Error Resume Next
         descrizione.Text = DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("Description").Value
         C_Gruppo = DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("IdGruppo").Value
@@ -328,9 +329,11 @@ Public Class SitgenChiusureVellalor
         Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
 
         If IsNt(C_Riga) = True Then
+            Me.Cursor = System.Windows.Forms.Cursors.Default
             Exit Sub
         End If
 
+        On Error GoTo Rilascia
         With rrcd1
             .Open("Select * from tabellacontiutili where id = " & C_Riga, cn, 1, 2)
             ' A saved group always clears IdConto. On the next load, CaricaSitgen rewrites
@@ -345,11 +348,21 @@ Public Class SitgenChiusureVellalor
         ' Reset so the next save needs a fresh row and group choice. The grid is then reloaded to
         ' show the stored value.
         C_Gruppo = 0
+        C_Riga = 0
         descrizione.Text = ""
         DCBItem1.Text = ""
         Ridimensiona_TabDC()
         On Error Resume Next
         Me.Cursor = System.Windows.Forms.Cursors.Default
+        Exit Sub
+Rilascia:
+        Dim Errore As Exception = Err.GetException()
+        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        Me.Cursor = System.Windows.Forms.Cursors.Default
+        Throw Errore
     End Sub
 
     Private Sub CommandClose_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CommandClose.Click
