@@ -15,6 +15,7 @@ Partial Public Class SitgenContrattoPr
         ' Column 0 is ID, the first column of the grid query.
         If IsNt(DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells(0).Value) = True Then Exit Sub
         C_Riga = DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("ID").Value
+        C_Conto = 0
 
         ' Errors are skipped from here, so a bad Description or idconto leaves the fields partly
         ' filled while C_Riga is already set.
@@ -70,7 +71,7 @@ Partial Public Class SitgenContrattoPr
                 sql = sql & vbCrLf & " ContoReport like '%" & Replace(DCBItem1.Text, "'", "''") & "%'"
                 sql = sql & vbCrLf & " OR NomeConto like '%" & Replace(DCBItem1.Text, "'", "''") & "%'"
                 sql = sql & vbCrLf & " )"
-                TblInput = TblInput & " and not exists (select idconto from tipoanagrafica where idconto = P.idconto)"
+                sql = sql & vbCrLf & " and not exists (select idconto from tipoanagrafica where idconto = P.idconto)"
                 sql = sql & vbCrLf & " order by P.NomeConto + ' ' + P.Contoreport"
                 CaricaCB(DCBItem1, sql, "nomeconto", "IdConto")
             End If
@@ -91,7 +92,7 @@ Partial Public Class SitgenContrattoPr
                 sql = sql & vbCrLf & " and NOT ("
                 sql = sql & vbCrLf & " P.IDConto =  " & F_ContoPartners()
                 sql = sql & vbCrLf & " ) "
-                TblInput = TblInput & " and not exists (select idconto from tipoanagrafica where idconto = P.idconto)"
+                sql = sql & vbCrLf & " and not exists (select idconto from tipoanagrafica where idconto = P.idconto)"
                 sql = sql & vbCrLf & " order by  P.NomeConto + ' ' + P.Contoreport"
                 CaricaCB(DCBItem1, sql, "nomeconto", "IdConto")
                 DCBItem1.Text = ""
@@ -122,7 +123,7 @@ Partial Public Class SitgenContrattoPr
         sql = sql & vbCrLf & " and NOT ("
         sql = sql & vbCrLf & " P.IDConto =  " & F_ContoPartners()
         sql = sql & vbCrLf & " ) "
-        sql = sql & vbCrLf & " and  not  (contoreport  Like '%" & Validi & "')"
+        sql = sql & vbCrLf & " and  not  (contoreport  Like '%" & Validi & "' OR contoreport Like '%" & Validi & "0' OR contoreport Like '%" & Validi & "00' OR contoreport Like '%" & Validi & "000')"
         ' The load list also leaves out accounts that appear in tipoanagrafica.
         sql = sql & vbCrLf & " and not exists (select idconto from tipoanagrafica where idconto = P.idconto)"
         sql = sql & " ORDER BY "
@@ -207,9 +208,10 @@ Partial Public Class SitgenContrattoPr
     Private Sub Command8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Command8.Click
         Cursor = System.Windows.Forms.Cursors.WaitCursor
 
-        If IsNt(C_Riga) = True Then Exit Sub
+        If IsNt(C_Riga) = True Then Cursor = System.Windows.Forms.Cursors.Default : Exit Sub
         ' The row is opened keyset with a pessimistic lock, so it stays locked until Update and
         ' Close below.
+        On Error GoTo Rilascia
         rrcd1.Open("Select * from TabellaContiUtiliTransfersHq where id = " & C_Riga, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         rrcd1.Fields("idconto").Value = C_Conto
         ' idconto1 is derived from the account just written, and the grid joins idconto1 to
@@ -221,12 +223,21 @@ Partial Public Class SitgenContrattoPr
         ' Reset after saving so the next save needs a fresh row and account pick; the grid is
         ' reloaded to show the stored values.
         C_Conto = 0
+        C_Riga = 0
         descrizione.Text = ""
         DCBItem1.Text = ""
         Ridimensiona_TabDC()
         On Error Resume Next
         Cursor = System.Windows.Forms.Cursors.Default
-
+        Exit Sub
+Rilascia:
+        Dim Errore As Exception = Err.GetException()
+        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        Cursor = System.Windows.Forms.Cursors.Default
+        Throw Errore
     End Sub
     Private Sub CommandClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CommandClose.Click
         Close()
