@@ -17,6 +17,9 @@ Public Class SitgenDC
             Exit Sub
         End If
         C_Riga = DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("ID").Value
+        C_Conto = 0
+        descrizione.Text = ""
+        DCBItem1.Text = ""
         ' From here a failing line is skipped, so a row with no description or account still gives
         ' the dropdown focus.
         On Error Resume Next
@@ -84,7 +87,7 @@ Public Class SitgenDC
                 sql = sql & vbNewLine & " ContoReport like '%" & Replace(Me.DCBItem1.Text, "'", "''") & "%'"
                 sql = sql & vbNewLine & " OR NomeConto like '%" & Replace(Me.DCBItem1.Text, "'", "''") & "%'"
                 sql = sql & vbNewLine & " )"
-                TblInput = TblInput & " and not exists (select idconto from tipoanagrafica where idconto = P.idconto)"
+                sql = sql & vbNewLine & " and not exists (select idconto from tipoanagrafica where idconto = P.idconto)"
                 sql = sql & vbNewLine & " order by P.NomeConto + ' ' + P.Contoreport"
                 CaricaValoriControlli.CaricaCB(DCBItem1, sql, "nomeconto", "IdConto")
             End If
@@ -117,7 +120,7 @@ Public Class SitgenDC
                 sql = sql & vbNewLine & " OR P.IDConto =  " & F_ContoInviiTraloco()
                 sql = sql & vbNewLine & " OR P.IDConto =  " & Id_ContoIntroiti()
                 sql = sql & vbNewLine & " ) "
-                TblInput = TblInput & " and not exists (select idconto from tipoanagrafica where idconto = P.idconto)"
+                sql = sql & vbNewLine & " and not exists (select idconto from tipoanagrafica where idconto = P.idconto)"
                 sql = sql & vbNewLine & " order by  P.NomeConto + ' ' + P.Contoreport"
                 CaricaValoriControlli.CaricaCB(DCBItem1, sql, "nomeconto", "IdConto")
                 DCBItem1.Text = ""
@@ -145,8 +148,8 @@ Public Class SitgenDC
         sql = sql & vbNewLine & " FROM        conti AS P "
         sql = sql & vbNewLine & " where  "
         sql = sql & vbNewLine & " (IdProgetto = 10000001)"
-        ' Excludes report codes ending in .0.
-        sql = sql & vbNewLine & " and  not  (contoreport  Like '%" & Tosearch & "')"
+        ' Excludes report codes ending in .0, .00, .000 and .0000, as the F8 and F9 lists do.
+        sql = sql & vbNewLine & " and  not  (contoreport  Like '%" & Tosearch & "' OR contoreport Like '%" & Tosearch & "0' OR contoreport Like '%" & Tosearch & "00' OR contoreport Like '%" & Tosearch & "000')"
         sql = sql & vbNewLine & " and not exists (select idconto from tipoanagrafica where idconto = P.idconto)"
         sql = sql & vbNewLine & " and NOT ("
         sql = sql & vbNewLine & " P.IDConto =  " & F_ContoInvii()
@@ -250,11 +253,13 @@ Public Class SitgenDC
         Cursor = Cursors.WaitCursor
 
         If IsNt(C_Riga) Then
+            Cursor = Cursors.Default
             Exit Sub
         End If
 
         ' Opens only the row chosen by double-click, with a pessimistic lock, so the row is held
         ' until Update and Close.
+        On Error GoTo ErrSalva
         rrcd1.Open("Select * from tabellacontiutili where id = " & C_Riga, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         rrcd1.Fields("idconto").Value = C_Conto
         ' The group link is always derived from the account just written, so idconto and idconto1
@@ -263,7 +268,8 @@ Public Class SitgenDC
         rrcd1.Update()
         rrcd1.Close()
 
-        ' C_Riga is kept, so saving again without a new double-click writes to the same row.
+        ' C_Riga is cleared, so saving again needs a new double-click on a row.
+        C_Riga = 0
         C_Conto = 0
         descrizione.Text = ""
         DCBItem1.Text = ""
@@ -271,6 +277,16 @@ Public Class SitgenDC
         ' Gestione errori
         On Error Resume Next
         Cursor = Cursors.Default
+        Exit Sub
+
+ErrSalva:
+        Dim ErrSalvaEx As Exception = Err.GetException()
+        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        Cursor = Cursors.Default
+        Throw ErrSalvaEx
 
     End Sub
 
