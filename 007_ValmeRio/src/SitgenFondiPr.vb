@@ -19,8 +19,9 @@ Public Class SitgenFondiPr
         ' Ridimensiona_TabDC must keep these names.
         If IsNt(DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells(0).Value) Then Exit Sub
         C_Riga = DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("ID").Value
-        ' From here errors are ignored, so a null idconto or a failed lookup leaves the fields
-        ' partly filled instead of raising.
+        ' From here errors are ignored, so a null idconto (C_Conto stays 0) or a failed lookup
+        ' leaves the fields partly filled instead of raising.
+        C_Conto = 0
         On Error Resume Next
         descrizione.Text = DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("Description").Value
         C_Conto = DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("idconto").Value
@@ -73,7 +74,7 @@ Public Class SitgenFondiPr
                 sql &= vbCrLf & " OR NomeConto like '%" & Replace(DCBItem1.Text, "'", "''") & "%'"
                 sql &= vbCrLf & " )"
 
-                TblInput = TblInput & " and not exists (select idconto from tipoanagrafica where idconto = P.idconto)"
+                sql &= vbCrLf & " and not exists (select idconto from tipoanagrafica where idconto = P.idconto)"
 
                 sql &= vbCrLf & " order by P.NomeConto + ' ' + P.Contoreport"
                 CaricaCB(DCBItem1, sql, "nomeconto", "IdConto")
@@ -96,7 +97,7 @@ Public Class SitgenFondiPr
                 sql &= vbCrLf & " P.IDConto =  " & F_ContoPartners()
                 sql &= vbCrLf & " ) "
 
-                TblInput = TblInput & " and not exists (select idconto from tipoanagrafica where idconto = P.idconto)"
+                sql &= vbCrLf & " and not exists (select idconto from tipoanagrafica where idconto = P.idconto)"
 
                 sql &= vbCrLf & " order by  P.NomeConto + ' ' + P.Contoreport"
                 CaricaCB(DCBItem1, sql, "nomeconto", "IdConto")
@@ -128,8 +129,8 @@ Public Class SitgenFondiPr
         sql &= vbCrLf & " and NOT ("
         sql &= vbCrLf & " P.IDConto =  " & F_ContoPartners()
         sql &= vbCrLf & " ) "
-        ' This matches only a ".0" ending, so "4.00" shows on load but is hidden after F8 or F9.
-        sql &= vbCrLf & " and  not  (contoreport  Like '%" & FiltroCB & "')"
+        ' This matches endings ".0" to ".0000", as the F8 and F9 lists do.
+        sql &= vbCrLf & " and  not  (contoreport  Like '%" & FiltroCB & "' OR contoreport Like '%" & FiltroCB & "0' OR contoreport Like '%" & FiltroCB & "00' OR contoreport Like '%" & FiltroCB & "000')"
         sql &= vbCrLf & " and not exists (select idconto from tipoanagrafica where idconto = P.idconto)"
         sql &= " ORDER BY "
         sql &= " NomeConto"
@@ -204,9 +205,10 @@ Public Class SitgenFondiPr
 
     Private Sub Command8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Command8.Click
         Me.Cursor = Cursors.WaitCursor
+        On Error GoTo Ripristina
         ' C_Riga is set only by a double-click on a row, and without it there is nothing to
         ' update.
-        If IsNt(C_Riga) Then Exit Sub
+        If IsNt(C_Riga) Then Me.Cursor = Cursors.Default : Exit Sub
         ' The pessimistic keyset lock holds this single row until Update and Close.
         rrcd1.Open("Select * from TabellaContiUtiliTransfersHq where id = " & C_Riga, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
@@ -227,6 +229,15 @@ Public Class SitgenFondiPr
         Ridimensiona_TabDC()
         On Error Resume Next
         Me.Cursor = Cursors.Default
+        Exit Sub
+Ripristina:
+        Me.Cursor = Cursors.Default
+        Dim ErrSalvataggio As Exception = Err.GetException()
+        If rrcd1.State <> ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        Throw ErrSalvataggio
     End Sub
 
     Private Sub CommandClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CommandClose.Click
