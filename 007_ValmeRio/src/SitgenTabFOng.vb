@@ -10,9 +10,10 @@ Public Class SitgenTabFOng
 
 
 		' C_Riga is the row ID that the save button writes to; the reads after On Error Resume
-		' Next leave earlier values in place if a cell cannot be read.
+		' Next leave earlier values in place if a cell cannot be read, but C_Conto starts at 0.
 		If IsNothing.IsNt(DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells(0).Value) Then Exit Sub
 		C_Riga = DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("ID").Value
+		C_Conto = 0
 
 		On Error Resume Next
 		descrizione.Text = DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("Description").Value
@@ -112,8 +113,8 @@ Public Class SitgenTabFOng
 		TraduciFormSitgenTabFOng()
 		chiave = ".0"
 
-		' The starting list excludes only codes ending in .0, and also leaves out accounts already
-		' in TabellaContiUtili.
+		' The starting list excludes codes ending in .0 to .0000, and also leaves out accounts
+		' already in TabellaContiUtili.
 		sql = "SELECT     P.IdConto"
 		sql += vbCrLf & ", P.NomeConto + ' ' + P.Contoreport as NomeConto"
 		sql += vbCrLf & " FROM        conti AS P "
@@ -122,7 +123,7 @@ Public Class SitgenTabFOng
 		sql += vbCrLf & " and NOT ("
 		sql += vbCrLf & " P.IDConto =  " & F_ContoPartners()
 		sql += vbCrLf & " ) "
-		sql += vbCrLf & " and  not  (contoreport  Like '%" & chiave & "')"
+		sql += vbCrLf & " and  not  (contoreport  Like '%" & chiave & "' OR contoreport Like '%" & chiave & "0' OR contoreport Like '%" & chiave & "00' OR contoreport Like '%" & chiave & "000')"
 		sql += vbCrLf & " and not exists (select idconto from tipoanagrafica where idconto = P.idconto)"
 		sql += vbCrLf & " and not exists (select idconto from TabellaContiUtili where idconto = P.idconto)"
 		sql += " ORDER BY "
@@ -214,7 +215,8 @@ Public Class SitgenTabFOng
 		End If
 		' The row is opened with a keyset cursor and pessimistic lock so its fields can be edited
 		' and written back with Update.
-		rrcd1.Open("Select * from tabellacontiutili where id = " & C_Riga, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+		On Error GoTo Rilascia
+		rrcd1.Open("Select * from TabellaContiUtiliTransfersHq where id = " & C_Riga, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 		rrcd1.Fields("idconto").Value = C_Conto
 		' idconto1 is derived from the idconto value just stored, so this assignment must stay
 		' after the one above.
@@ -230,8 +232,15 @@ Public Class SitgenTabFOng
 		Ridimensiona_TabFOng()
 		On Error Resume Next
 		Cursor = Cursors.Default
-
-
+		Exit Sub
+Rilascia:
+		Dim Errore As Exception = Err.GetException()
+		If rrcd1.State <> ObjectStateEnum.adStateClosed Then
+			If rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+			rrcd1.Close()
+		End If
+		Cursor = Cursors.Default
+		Throw Errore
 	End Sub
 
 	Private Sub CommandClose_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CommandClose.Click
