@@ -104,7 +104,7 @@ Partial Friend Class Sm_Conti
 
 
     Private Sub Command1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command1.Click
-        ' Errors are resumed past, so the form still closes even if Aggiorna fails part way.
+        ' Errors are resumed past, but the form stays open when Aggiorna fails part way.
         On Error Resume Next
         ' An empty grid means there is nothing to write back, so the form closes without calling
         ' Aggiorna.
@@ -113,8 +113,14 @@ Partial Friend Class Sm_Conti
             Exit Sub
         End If
 
+        Err.Clear()
         Aggiorna()
         Me.Cursor = System.Windows.Forms.Cursors.Default
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            If rrcd4.State = ObjectStateEnum.adStateOpen Then rrcd4.CancelUpdate() : rrcd4.Close()
+            Exit Sub
+        End If
         Me.Close()
 
     End Sub
@@ -130,8 +136,14 @@ Partial Friend Class Sm_Conti
 
         Me.Cursor = System.Windows.Forms.Cursors.AppStarting
 
+        Err.Clear()
         Aggiorna()
         Me.Cursor = System.Windows.Forms.Cursors.Default
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            If rrcd4.State = ObjectStateEnum.adStateOpen Then rrcd4.CancelUpdate() : rrcd4.Close()
+            Exit Sub
+        End If
         Me.Close()
 
     End Sub
@@ -814,10 +826,10 @@ Partial Friend Class Sm_Conti
         ' SELECT shifts every header, width and format.
         DataGrid1.Columns(0).Visible = False
 
-        DataGrid1.Columns(1).HeaderText = "Conto"
+        DataGrid1.Columns(1).HeaderText = "Budget Item"
         DataGrid1.Columns(1).Width = 90
 
-        DataGrid1.Columns(2).HeaderText = "Budget Item"
+        DataGrid1.Columns(2).HeaderText = "Conto"
         DataGrid1.Columns(2).Width = 200
 
         DataGrid1.Columns(3).HeaderText = "Descrizione"
@@ -914,7 +926,8 @@ Partial Friend Class Sm_Conti
 
         ' The line's reporting project is kept in C_progettorendiconto_old so it can be compared
         ' after editing.
-        C_progettorendiconto_old = rrcd0.Fields("idprogettorendiconto").Value
+        C_progettorendiconto_old = 0
+        If Not IsNothing.IsNt(rrcd0.Fields("idprogettorendiconto").Value) Then C_progettorendiconto_old = rrcd0.Fields("idprogettorendiconto").Value
 
         rrcd0.Close()
     End Sub
