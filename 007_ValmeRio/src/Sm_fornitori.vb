@@ -11,9 +11,9 @@ Friend Class Sm_fornitori
 		Me.Close()
 	End Sub
 	Private Sub Sm_fornitori_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
-		' Any failing statement, including the connection or the query, is skipped and loading
-		' carries on.
-		On Error Resume Next
+		' A failing statement, including the connection or the query, stops loading and the error
+		' is shown.
+		On Error GoTo ErroreCaricamento
 		' Ridimensiona addresses columns by position, so this select order fixes them: 0
 		' IDTransazione, 8 to 11 the four amounts, 19 TipoIva, 20 NumeroFattura. Inserting or
 		' moving a column shifts every index there.
@@ -91,6 +91,9 @@ Friend Class Sm_fornitori
 		DataGrid1.ReadOnly = True
 		On Error Resume Next
 		Call Ridimensiona()
+		Exit Sub
+ErroreCaricamento:
+		MsgBox(Err.Description)
 	End Sub
 	Private Sub Ridimensiona()
 		' If fewer columns come back, the out-of-range lines are skipped rather than stopping the
@@ -103,9 +106,9 @@ Friend Class Sm_fornitori
 		Next
 		DataGrid1.Columns(1).Visible = False
 		DataGrid1.Columns(2).Width = 200
-		DataGrid1.Columns(2).HeaderText = "Conto"
+		DataGrid1.Columns(2).HeaderText = "Budget Item"
 		DataGrid1.Columns(3).Width = 200
-		DataGrid1.Columns(3).HeaderText = "Budget Item"
+		DataGrid1.Columns(3).HeaderText = "Conto"
 		DataGrid1.Columns(4).Width = 200
 		DataGrid1.Columns(5).Width = 200
 		DataGrid1.Columns(6).Visible = False
