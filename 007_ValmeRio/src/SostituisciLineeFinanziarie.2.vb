@@ -22,7 +22,7 @@ Partial Module SostituisciLineeFinanziarie
         rrcd0.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         Dim tp, nu, as0, nu1 As String
 
-        While Not rrcd0.EOF
+        While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
             tp = Trim(rrcd0.Fields("Type").Value)
             nu = Trim(rrcd0.Fields("Number").Value)
             nu1 = Trim(rrcd0.Fields("TitoloBreve").Value)
@@ -59,7 +59,7 @@ Partial Module SostituisciLineeFinanziarie
         rrcd0.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         Dim tp1, nu2, as1, nu11 As String
 
-        While Not rrcd0.EOF
+        While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
             tp1 = Trim(rrcd0.Fields("Type").Value)
             nu2 = Trim(rrcd0.Fields("Number").Value)
             nu11 = Trim(rrcd0.Fields("TitoloBreve").Value)
@@ -120,7 +120,7 @@ Errore:
         rrcd0.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         Dim tp, nu, as0, nu1 As String
 
-        While Not rrcd0.EOF
+        While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
             tp = rrcd0.Fields("Type").Value
             nu = rrcd0.Fields("Number").Value
             nu1 = rrcd0.Fields("TitoloBreve").Value
