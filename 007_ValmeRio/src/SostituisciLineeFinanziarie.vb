@@ -204,6 +204,7 @@ u:
 L0:
         MsgBox(Err.Description)
         SalvaInTxtComando(sql)
+        If sql.StartsWith("insert into finanziatoreTMP") Then Exit Sub
         Resume Next
     End Sub
 End Module
