@@ -358,8 +358,10 @@ AncoraP:
         appoggio.Close()
         ' This drops the final "or " so the string can go straight into a WHERE clause. For
         ' accounts 10 and 12 with cc "M" it gives " M.idconto =  10 or  M.idconto =  12 ". If no
-        ' account matches, the string is empty, Left gets a length of -3 and raises an error.
-        F_FondoApportoOng = Left(F_FondoApportoOng, Len(F_FondoApportoOng) - 3)
+        ' account matches, the string is returned empty.
+        If Len(F_FondoApportoOng) >= 3 Then
+            F_FondoApportoOng = Left(F_FondoApportoOng, Len(F_FondoApportoOng) - 3)
+        End If
 
     End Function
 
