@@ -68,7 +68,7 @@ Partial Module StampaRicevuta
         ' The union text is appended inside the same parentheses as the idprogetto test. It must
         ' therefore be a valid continuation of that condition.
         If S_Unione = True Then
-            sql = sql & Stringa_UnioneP
+            sql = sql & Replace(Stringa_UnioneP, "Partitadoppia", "A")
         End If
 
         sql = sql + vbNewLine + " )"
