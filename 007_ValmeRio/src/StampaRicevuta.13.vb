@@ -41,7 +41,7 @@ Partial Module StampaRicevuta
         StringaSpeseCash = StringaSpeseCash & vbCrLf & "EXISTS"
         StringaSpeseCash = StringaSpeseCash & vbCrLf & " ("
         StringaSpeseCash = StringaSpeseCash & "SELECT  * FROM  " & NomeContabilità & " AS C "
-        StringaSpeseCash = StringaSpeseCash & " INNER JOIN conti ON " & NomeContabilità & ".IDConto = conti.IdConto"
+        StringaSpeseCash = StringaSpeseCash & " INNER JOIN conti ON C.IDConto = conti.IdConto"
         StringaSpeseCash = StringaSpeseCash & vbCrLf & " where "
         StringaSpeseCash = StringaSpeseCash & vbCrLf & "("
         StringaSpeseCash = StringaSpeseCash & vbCrLf & "("
