@@ -573,9 +573,8 @@ Partial Module StampaRicevuta
         sql = sql & vbCrLf & " progettitermine.UltimoReport, "
         sql = sql & vbCrLf & " progettitermine.dataRendiconto"
 
-        ' From here an error jumps to database_err, which resumes at the next statement, so a
-        ' failed CREATE is not raised to the caller. If the first CREATE fails, the second one
-        ' finds no PreparaStampaSalTmp and fails as well.
+        ' From here an error jumps to database_err, which raises it to the caller, so a failed
+        ' CREATE stops the routine before the second view is attempted.
         On Error GoTo database_err
         cn.Execute(sql)
 
@@ -635,14 +634,13 @@ Partial Module StampaRicevuta
 
 
         cn.Execute(sql)
-        ' Exit Sub keeps the normal path from running into database_err, where Resume Next without
-        ' an active error would itself raise one.
+        ' Exit Sub keeps the normal path from running into database_err.
         Exit Sub
 
 
-' Resumes at the statement after the failing one, so the routine carries on to the end.
+' Raises the error again so the caller sees the failure.
 database_err:
-        Resume Next
+        Err.Raise(Err.Number, Err.Source, Err.Description)
     End Sub
 
 
