@@ -20,10 +20,11 @@ Partial Module StampaRicevuta
 
         '_____________________________
         Dim data As Date
+        Dim dataPeriodo As Date
 
         ' The view is dropped before it is created again. When the view does not exist yet, the
-        ' error is swallowed by On Error Resume Next. All errors are swallowed, so if the CREATE
-        ' VIEW below fails, no view is left and the caller is not told.
+        ' error is swallowed by On Error Resume Next. If the CREATE VIEW below fails, no view is
+        ' left and the error reaches the caller.
         sql = "drop view PreparaStampaSpeseYear"
         cn.Execute(sql)
 
@@ -504,6 +505,7 @@ Partial Module StampaRicevuta
             ' A period starts the day after the previous end. DateSerial carries an overflowing
             ' day into the next month or year, so 31-12-2002 becomes 01-01-2003.
             data = DateSerial(Year(data), Month(data), Day(data) + 1)
+            dataPeriodo = data
 
 
             If DataRep = False Then
@@ -514,7 +516,11 @@ Partial Module StampaRicevuta
 
 
             'PROVA
-            data = DateSerial(Year(data), Mese + 1, 0)
+            If Month(data) < Mese Then
+                data = DateSerial(Year(data), Mese + 1, 0)
+            Else
+                data = DateSerial(Year(data) + 1, Mese + 1, 0)
+            End If
             ' A period never ends after DataFine. Once it is clipped, data equals DataFine and the
             ' loop condition stops the loop.
             If data > DataFine Then
@@ -546,7 +552,7 @@ Partial Module StampaRicevuta
             '_______ aggiunto 21-04-2022
             sql = sql & vbCrLf & " and "
 
-            data = DateSerial(Year(data), Month(data), Day(data) + 1)
+            data = dataPeriodo
 
 
             If DataRep = False Then
@@ -557,7 +563,11 @@ Partial Module StampaRicevuta
 
 
             'PROVA
-            data = DateSerial(Year(data), Mese + 1, 0)
+            If Month(data) < Mese Then
+                data = DateSerial(Year(data), Mese + 1, 0)
+            Else
+                data = DateSerial(Year(data) + 1, Mese + 1, 0)
+            End If
             If data > DataFine Then
                 data = DataFine
             End If
@@ -688,7 +698,8 @@ Partial Module StampaRicevuta
         sql = sql & Nome_tabella & ".PContribution,  "
         sql = sql & Nome_tabella & ".O_Contribution  "
 
-        ' With On Error Resume Next, a SQL error raised by CREATE VIEW does not reach the caller.
+        ' Error trapping is reset here, so a SQL error raised by CREATE VIEW reaches the caller.
+        On Error GoTo 0
         cn.Execute(sql)
 
     End Sub
