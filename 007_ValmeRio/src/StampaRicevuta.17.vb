@@ -50,7 +50,7 @@ Partial Module StampaRicevuta
             sql = sql & vbCrLf & " sum(" & Nome_tabella & ".Revision2 / " & Int(F_TassoBudget(Id_Progetto) * 1000000) & "*1000000) aS Revision2,"
             sql = sql & vbCrLf & " Sum( " & Nome_tabella & ".BudgetRevised2 / " & Int(F_TassoBudget(Id_Progetto) * 1000000) & "*1000000) aS BudgetRevised2, "
             sql = sql & vbCrLf & " sum(" & Nome_tabella & ".Revision3 / " & Int(F_TassoBudget(Id_Progetto) * 1000000) & "*1000000) aS Revision3,"
-            sql = sql & vbCrLf & " Sum( " & Nome_tabella & ".BudgetRevised3) As BudgetRevised3, "
+            sql = sql & vbCrLf & " Sum( " & Nome_tabella & ".BudgetRevised3 / " & Int(F_TassoBudget(Id_Progetto) * 1000000) & "*1000000) aS BudgetRevised3, "
             sql = sql & vbCrLf & " sum(" & Nome_tabella & ".Revision4 / " & Int(F_TassoBudget(Id_Progetto) * 1000000) & "*1000000) aS Revision4,"
             sql = sql & vbCrLf & " Sum( " & Nome_tabella & ".BudgetRevised4 / " & Int(F_TassoBudget(Id_Progetto) * 1000000) & "*1000000) aS BudgetRevised4, "
             sql = sql & vbCrLf & " sum(" & Nome_tabella & ".Revision5 / " & Int(F_TassoBudget(Id_Progetto) * 1000000) & "*1000000) aS Revision5,"
