@@ -185,13 +185,9 @@ Partial Module StampaRicevuta
         sql = sql & vbCrLf & ", "
         ' Each pass reads DateArray2(i + 1), so DateArray2 needs N_Interim + 1 entries. With
         ' N_Interim 0, only the overall BudgetRealizzato column is produced.
+        ' NomeContabilità is spliced in as the ledger table name and defaults to Partitadoppia.
+        If IsNt(NomeContabilità) = True Then NomeContabilità = "Partitadoppia"
         For i = 0 To N_Interim - 1
-            ' NomeContabilità is spliced in as the ledger table name and defaults to
-            ' Partitadoppia.
-            If IsNt(NomeContabilità) = True Then
-                NomeContabilità = "Partitadoppia"
-            End If
-
             ' Sum over no matching rows yields NULL. The CASE turns that into 0, so accounts with
             ' no movements show 0. The same subquery is written twice, once for the test and once
             ' for the value.
@@ -381,6 +377,7 @@ Partial Module StampaRicevuta
 
         '---------------------------------------------------------
 
+        On Error GoTo InsertError
         cn.Execute(sql)
         '----------------Creando la vista per l'analisi----------------------------
         sql = " CREATE VIEW [AAARep] AS "
@@ -440,8 +437,7 @@ Partial Module StampaRicevuta
         sql = sql & vbCrLf & " O_Contribution "
 
 
-        ' From here on, a failure jumps to InsertError. Only the AAARep creation is covered by
-        ' this handler.
+        ' A failure in either view creation jumps to InsertError.
         On Error GoTo InsertError
         cn.Execute(sql)
         Exit Sub
@@ -453,8 +449,8 @@ InsertError:
         MsgBox(Err.Description())
         SalvaInTxtComando(sql)
 
-        ' Resume Next continues with the statement after the failing Execute, which is Exit Sub.
-        Resume Next
+        ' Exit Sub leaves without running any later statement.
+        Exit Sub
 
     End Sub
 End Module
