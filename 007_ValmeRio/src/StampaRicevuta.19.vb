@@ -11,9 +11,11 @@ Partial Module StampaRicevuta
         ' Errors are ignored up to here, so dropping a view that does not exist yet does no harm.
         Ssql = "drop view StampaBudgetVis"
         cn.Execute(Ssql)
+        On Error GoTo Canc1
 
         CaricaDateReport(C_Progetto)
 
+        On Error Resume Next
         ' When Gestione_BudgetTabUn is loaded, N_revisione keeps its current value. Under On Error
         ' Resume Next, Revisions text that CShort cannot convert also leaves it unchanged.
         If IsLd("Gestione_BudgetTabUn") Then
@@ -25,6 +27,7 @@ Partial Module StampaRicevuta
         Else
             CaricaDateReport(C_Progetto)
         End If
+        On Error GoTo Canc1
 
         ' A missing project id is replaced with 10000001 while building the SQL. FlagErr then sets
         ' C_Progetto to 0 before returning, and the caller sees that because it is ByRef.
@@ -252,6 +255,10 @@ Partial Module StampaRicevuta
 
         cn.Execute(Ssql)
 
+        If FlagErr Then C_Progetto = 0
+        Exit Sub
+Canc1:
+        MsgBox(Err.Description)
         If FlagErr Then C_Progetto = 0
         Exit Sub
 Canc2:
