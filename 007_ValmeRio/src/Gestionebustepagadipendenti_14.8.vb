@@ -13,7 +13,7 @@ Partial Friend Class Gestionebustepagadipendenti_14
         ' The rounding account comes from row 17 of tabellacontiutili. If the row or its account
         ' is missing, the method warns and stops before any record is added.
         rrcd22.Open("select * from tabellacontiutili where id = 17", cn, 3, 2)
-        If Not rrcd22.EOF Then
+        If Not rrcd22.EOF AndAlso Not IsDBNull(rrcd22.Fields("idconto").Value) Then
             N_Conto = CDbl(rrcd22.Fields("idconto").Value)
             rrcd22.Close()
         Else

@@ -17,7 +17,7 @@ Partial Class Gestionebustepagadipendentiinserimento_14
         ' The rounding account comes from row 17 of tabellacontiutili. If that row is missing, a
         ' warning is shown and nothing is posted.
         rrcd22.Open("select * from tabellacontiutili where id = 17", cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
-        If Not rrcd22.EOF Then
+        If Not rrcd22.EOF AndAlso Not IsDBNull(rrcd22.Fields("idconto").Value) Then
 
             ConOut = rrcd22.Fields("idconto").Value
             rrcd22.Close()

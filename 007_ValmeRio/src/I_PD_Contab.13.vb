@@ -65,7 +65,7 @@ Partial Module I_PD_Contab
         ' The rounding account comes from this configuration row. If the row is missing, or its
         ' idconto is empty, a warning is shown and no entry is written.
         rrcd22.Open("select * from tabellacontiutili where id = 17", cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
-        If Not rrcd22.EOF Then
+        If Not rrcd22.EOF AndAlso Not IsDBNull(rrcd22.Fields("idconto").Value) Then
             IdConto = rrcd22.Fields("idconto").Value
             rrcd22.Close()
         Else

@@ -13,7 +13,7 @@ Partial Module I_PD_Contab
         ' warned and no journal row is added.
         rrcd22.Open("select * from tabellacontiutili where id = 17", cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         Dim IdCont As Integer
-        If Not rrcd22.EOF Then
+        If Not rrcd22.EOF AndAlso Not IsDBNull(rrcd22.Fields("idconto").Value) Then
             IdCont = CInt(rrcd22.Fields("idconto").Value)
             rrcd22.Close()
         Else
