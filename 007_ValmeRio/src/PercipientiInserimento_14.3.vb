@@ -530,6 +530,9 @@ Partial Friend Class PercipientiInserimento_14
             Me.DataReport.Text = Data_entrata
 
             'Trap Data Error
+            If Not IsDate(Me.DataPercipienti.Text) Then
+                Me.DataPercipienti.Focus() : Exit Sub
+            End If
             If ControllaDate((Me.DataPercipienti.Text), (Me.DataReport.Text), C_ProgettoRendiconto, Id_SedeGlobale) = False Then
                 MsgBox(S_WrongDate, MsgBoxStyle.Critical)
                 Me.DcProgetto.Text = ""
