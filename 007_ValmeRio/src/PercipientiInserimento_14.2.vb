@@ -375,6 +375,12 @@ Partial Friend Class PercipientiInserimento_14
             End If
         End If
     End Sub
+    Private Sub DCBItem_PreviewKeyDown(sender As Object, e As System.Windows.Forms.PreviewKeyDownEventArgs) Handles DCBItem.PreviewKeyDown
+        ' Tab is treated as an input key here so that KeyPress receives it and runs the project check.
+        If e.KeyData = System.Windows.Forms.Keys.Tab Then
+            e.IsInputKey = True
+        End If
+    End Sub
     Private Sub ComboSede_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ComboSede.Enter
 
         ' An office cannot be chosen before a project.
