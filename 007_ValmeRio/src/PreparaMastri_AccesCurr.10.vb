@@ -112,7 +112,7 @@ Partial Friend Class PreparaMastri_AccesCurr
 
         'salvo excel
 
-        NomeFile = "VariazioniBilancio_" & Day(DataFine.Text) & Month(DataFine.Text) & Year(DataFine.Text)
+        NomeFile = "VariazioniBilancio_" & Format(Day(DataFine.Text), "00") & Format(Month(DataFine.Text), "00") & Year(DataFine.Text)
         Call GestisciExcel.SalvaXls(NomeFile)
         Me.Cursor = Cursors.Default
 

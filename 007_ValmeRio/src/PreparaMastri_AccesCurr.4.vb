@@ -253,13 +253,13 @@ Partial Friend Class PreparaMastri_AccesCurr
         End If
 
         GestisciExcel.MyXl.Application.Visible = False
-        ' Both branches build the same name. Day and month are not padded, so 5 March 2024 gives
-        ' Balances532024.
+        ' Both branches build the same name. Day and month are zero-padded, so 5 March 2024 gives
+        ' Balances05032024.
         If IsNothing.IsNt(NomeFile) Then
-            NomeFile = "Balances" & Microsoft.VisualBasic.DateAndTime.Day(DataFine.Text) & Month(DataFine.Text) & Year(DataFine.Text)
+            NomeFile = "Balances" & Format(Microsoft.VisualBasic.DateAndTime.Day(DataFine.Text), "00") & Format(Month(DataFine.Text), "00") & Year(DataFine.Text)
 
         Else
-            NomeFile = "Balances" & Microsoft.VisualBasic.DateAndTime.Day(DataFine.Text) & Month(DataFine.Text) & Year(DataFine.Text)
+            NomeFile = "Balances" & Format(Microsoft.VisualBasic.DateAndTime.Day(DataFine.Text), "00") & Format(Month(DataFine.Text), "00") & Year(DataFine.Text)
         End If
 
         GestisciExcel.SalvaXls(NomeFile)

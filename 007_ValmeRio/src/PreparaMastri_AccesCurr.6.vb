@@ -221,11 +221,10 @@ Partial Friend Class PreparaMastri_AccesCurr
 
 
         If IsNt(NomeFile) Then
-            ' Day and month are concatenated without padding, so day 5 and month 3 give "53"
-            ' before the year.
-            NomeFile = "BalancesDeb-Creditors" & Day(CDate(DataFine.Text)) & Month(CDate(DataFine.Text)) & Year(CDate(DataFine.Text))
+            ' Day and month are zero-padded, so day 5 and month 3 give "0503" before the year.
+            NomeFile = "BalancesDeb-Creditors" & Format(Day(CDate(DataFine.Text)), "00") & Format(Month(CDate(DataFine.Text)), "00") & Year(CDate(DataFine.Text))
         Else
-            NomeFile = "BalancesDeb_Creditors" & Day(CDate(DataFine.Text)) & Month(CDate(DataFine.Text)) & Year(CDate(DataFine.Text))
+            NomeFile = "BalancesDeb_Creditors" & Format(Day(CDate(DataFine.Text)), "00") & Format(Month(CDate(DataFine.Text)), "00") & Year(CDate(DataFine.Text))
         End If
 
         SalvaXls(NomeFile)
