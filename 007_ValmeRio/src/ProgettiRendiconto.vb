@@ -75,6 +75,8 @@ Partial Friend Class ProgettiRendiconto
         If Not IsNt(DataGrid1.Rows.Count) Then
             On Error Resume Next
             C_Progetto = CDbl(DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("id").Value)
+            Data.Text = ""
+            Number.Text = ""
             progetto.Text = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("titolobreve").Value
             Data.Text = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("DataRendiconto").Value
             Number.Text = FormatNumber(DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("UltimoReport").Value, 2)
@@ -186,6 +188,7 @@ Partial Friend Class ProgettiRendiconto
         ' progettitermine row yet gets a new one keyed by its Id, so saving both inserts and
         ' updates.
         rrcd1.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+        Try
         If rrcd1.EOF Then
             rrcd1.AddNew()
             rrcd1.Fields("id").Value = C_Progetto
@@ -200,7 +203,10 @@ Partial Friend Class ProgettiRendiconto
             .Fields("UltimoReport").Value = FormatNumber(Valore, 2)
             .Update()
         End With
-        rrcd1.Close()
+        Finally
+            If rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End Try
         ' Reloads the grid so it shows the saved values.
         Ridimensiona()
     End Sub
