@@ -260,12 +260,12 @@ Partial Class Avvia_Bilanci
         strsql = strsql & vbNewLine & "        GruppiCoge.IDMacro = GruppiCogeRiclCee.IDMacroContiCoge"
         strsql = strsql & vbNewLine & " WHERE "
         strsql = strsql & vbNewLine & " ( "
-        ' The second block takes mastro 1 or 4 lines on project 10000001, plus any line whose
-        ' account is in area 4 or 5 whatever its mastro. The third and fourth blocks exclude area
-        ' 4/5 accounts with NOT EXISTS, so no line reaches both the second and a later block.
+        ' The second block takes mastro 1 or 4 lines on project 10000001, plus any mastro 1 or 4
+        ' line whose account is in area 4 or 5. The third and fourth blocks exclude area 4/5
+        ' accounts with NOT EXISTS, so no line reaches both the second and a later block.
         strsql = strsql & vbNewLine & " ((conti.idmastro = 1 or conti.idmastro = 4) and  "
         strsql = strsql & vbNewLine & " ( P.idprogettorendiconto = 10000001) ) "
-        strsql = strsql & vbNewLine & " Or ( EXISTS"
+        strsql = strsql & vbNewLine & " Or ( (conti.idmastro = 1 or conti.idmastro = 4) and EXISTS"
         strsql = strsql & vbNewLine & " (    SELECT  idconto FROM  AreaBilOng ABO "
         strsql = strsql & vbNewLine & "      WHERE"
         strsql = strsql & vbNewLine & "      ABO.idconto =  P.IdConto"

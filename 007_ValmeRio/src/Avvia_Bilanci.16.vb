@@ -248,12 +248,12 @@ Fl = "Create view EstrazioneBilancioProgetto as ("
         Fl = Fl & vbCrLf & " WHERE "
         Fl = Fl & vbCrLf & " ( "
         ' The second branch takes two kinds of row: mastro 1 or 4 rows booked to project 10000001,
-        ' and rows on accounts listed in AreaBilOng under areas 4 or 5. This OR pairs with the NOT
-        ' EXISTS in the first branch, so an area 4/5 account with a higher project id is summed
-        ' here and not there.
+        ' and mastro 1 or 4 rows on accounts listed in AreaBilOng under areas 4 or 5. This OR pairs
+        ' with the NOT EXISTS in the first branch, so an area 4/5 account with a higher project id
+        ' is summed here and not there.
         Fl = Fl & vbCrLf & " ((conti.idmastro = 1 or conti.idmastro = 4) and  "
         Fl = Fl & vbCrLf & " (P.idprogettorendiconto = 10000001) ) "
-        Fl = Fl & vbCrLf & " Or ( EXISTS"
+        Fl = Fl & vbCrLf & " Or ( (conti.idmastro = 1 or conti.idmastro = 4) and EXISTS"
         Fl = Fl & vbCrLf & " (    SELECT  idconto FROM  AreaBilOng ABO "
         Fl = Fl & vbCrLf & "      WHERE"
         Fl = Fl & vbCrLf & "      ABO.idconto = P.IdConto"

@@ -251,7 +251,7 @@ Partial Friend Class Avvia_Bilanci
         ' Own accounts of mastro 1 or 4 come only from id 10000001, and the area 4 or 5 accounts
         ' are added through the OR.
         Str = Str & vbCrLf & " (P.idprogettorendiconto = 10000001) ) "
-        Str = Str & vbCrLf & " Or ( EXISTS" ' al momento, per tirar fuori alcune "ELLE"
+        Str = Str & vbCrLf & " Or ( (conti.idmastro = 1 or conti.idmastro = 4) and EXISTS" ' al momento, per tirar fuori alcune "ELLE"
         Str = Str & vbCrLf & " (    SELECT  idconto FROM  AreaBilOng ABO "
         Str = Str & vbCrLf & "      WHERE"
         Str = Str & vbCrLf & "      ABO.idconto = P.IdConto"

@@ -264,11 +264,11 @@ Partial Friend Class Avvia_Bilanci
         StringaSql = StringaSql & vbCrLf & "       GruppiCoge.IDMacro = GruppiCogeRiclCee.IDMacroContiCoge"
         StringaSql = StringaSql & vbCrLf & " WHERE "
         StringaSql = StringaSql & vbCrLf & " ( "
-        ' This part takes rows for project 10000001 on mastro 1 or 4, or any row whose account is
-        ' in area 4 or 5. The second condition ignores both the mastro and the project.
+        ' This part takes rows for project 10000001 on mastro 1 or 4, or any mastro 1 or 4 row
+        ' whose account is in area 4 or 5. The second condition ignores the project.
         StringaSql = StringaSql & vbCrLf & " ((conti.idmastro = 1 or conti.idmastro = 4) and  "
         StringaSql = StringaSql & vbCrLf & " (P.idprogettorendiconto = 10000001) ) "
-        StringaSql = StringaSql & vbCrLf & " Or ( EXISTS"
+        StringaSql = StringaSql & vbCrLf & " Or ( (conti.idmastro = 1 or conti.idmastro = 4) and EXISTS"
         StringaSql = StringaSql & vbCrLf & " (    SELECT  idconto FROM  AreaBilOng ABO "
         StringaSql = StringaSql & vbCrLf & "      WHERE"
         StringaSql = StringaSql & vbCrLf & "      ABO.idconto = P.IdConto"

@@ -161,10 +161,10 @@ Partial Friend Class Avvia_Bilanci
 			StrSql = StrSql & vbCrLf & " WHERE "
 			StrSql = StrSql & vbCrLf & " ( "
 			StrSql = StrSql & vbCrLf & " ((conti.idmastro = 1 or conti.idmastro = 4) and  "
-			' This block takes lines of project 10000001 on mastro 1 or 4, or lines on any project
-			' whose account is in area 4 or 5.
+			' This block takes lines of project 10000001 on mastro 1 or 4, or mastro 1 or 4 lines on
+			' any project whose account is in area 4 or 5.
 			StrSql = StrSql & vbCrLf & " (P.idprogettorendiconto = 10000001) ) "
-			StrSql = StrSql & vbCrLf & " Or ( EXISTS"
+			StrSql = StrSql & vbCrLf & " Or ( (conti.idmastro = 1 or conti.idmastro = 4) and EXISTS"
 			StrSql = StrSql & vbCrLf & " (    SELECT  idconto FROM  AreaBilOng ABO "
 			StrSql = StrSql & vbCrLf & "      WHERE"
 			StrSql = StrSql & vbCrLf & "      ABO.idconto = P.IdConto"

@@ -254,14 +254,14 @@ Partial Friend Class Avvia_Bilanci
         appoggioddd = appoggioddd & vbCrLf & " WHERE "
         appoggioddd = appoggioddd & vbCrLf & " ( "
 
-        ' A row on an account mapped to area 4 or 5 qualifies whatever its mastro or project id.
-        ' The mastro 1 or 4 test applies only to the 10000001 project.
+        ' A mastro 1 or 4 row on an account mapped to area 4 or 5 qualifies whatever its project
+        ' id. Other mastro 1 or 4 rows qualify only on the 10000001 project.
         appoggioddd = appoggioddd & vbCrLf & " ((conti.idmastro = 1 or conti.idmastro = 4) and  "
 
         appoggioddd = appoggioddd & vbCrLf & " (P.idprogettorendiconto = 10000001) ) "
 
 
-        appoggioddd = appoggioddd & vbCrLf & " Or ( EXISTS"
+        appoggioddd = appoggioddd & vbCrLf & " Or ( (conti.idmastro = 1 or conti.idmastro = 4) and EXISTS"
         appoggioddd = appoggioddd & vbCrLf & " (    SELECT  idconto FROM  AreaBilOng ABO "
         appoggioddd = appoggioddd & vbCrLf & "      WHERE"
         appoggioddd = appoggioddd & vbCrLf & "      ABO.idconto = P.IdConto"

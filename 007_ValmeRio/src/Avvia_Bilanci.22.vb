@@ -294,7 +294,7 @@ Partial Friend Class Avvia_Bilanci
         St = St & vbCrLf & " ( "
         St = St & vbCrLf & " ((conti.idmastro = 1 or conti.idmastro = 4) and  "
         St = St & vbCrLf & " (P.idprogettorendiconto = 10000001) ) "
-        St = St & vbCrLf & " Or ( EXISTS"
+        St = St & vbCrLf & " Or ( (conti.idmastro = 1 or conti.idmastro = 4) and EXISTS"
         St = St & vbCrLf & " (    SELECT  idconto FROM  AreaBilOng ABO "
         St = St & vbCrLf & "      WHERE"
         St = St & vbCrLf & "      ABO.idconto = P.IdConto"

@@ -323,12 +323,12 @@ Partial Friend Class Avvia_Bilanci
         StringaSql = StringaSql & vbCrLf & " " & "( "
         StringaSql = StringaSql & vbCrLf & " " & "((conti.idmastro = 1 or conti.idmastro = 4) and  "
 
-        ' This second part takes mastro 1 and 4 rows of project 10000001. It also takes any row on
-        ' an account listed under area 4 or 5 in AreaBilOng, whatever its mastro or project.
+        ' This second part takes mastro 1 and 4 rows of project 10000001. It also takes mastro 1
+        ' and 4 rows on an account listed under area 4 or 5 in AreaBilOng, whatever their project.
         StringaSql = StringaSql & vbCrLf & " " & "(P.idprogettorendiconto = 10000001) ) "
 
         ' In PROGRAMMAZIONE1
-        StringaSql = StringaSql & vbCrLf & " " & "Or ( EXISTS"
+        StringaSql = StringaSql & vbCrLf & " " & "Or ( (conti.idmastro = 1 or conti.idmastro = 4) and EXISTS"
         StringaSql = StringaSql & vbCrLf & " " & "(    SELECT  idconto FROM  AreaBilOng ABO "
         StringaSql = StringaSql & vbCrLf & "" & "      WHERE"
         StringaSql = StringaSql & vbCrLf & "" & "      ABO.idconto = P.IdConto"

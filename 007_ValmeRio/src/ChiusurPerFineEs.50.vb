@@ -214,7 +214,7 @@ Partial Class ChiusurPerFineEs
         SR = SR & vbCrLf & " ( "
         SR = SR & vbCrLf & " ((conti.idmastro = 1 or conti.idmastro = 4) and  "
         SR = SR & vbCrLf & " (P.idprogettorendiconto = 10000001) ) "
-        SR = SR & vbCrLf & " Or ( EXISTS"
+        SR = SR & vbCrLf & " Or ( (conti.idmastro = 1 or conti.idmastro = 4) and EXISTS"
 
         SR = SR & vbCrLf & " (    SELECT  idconto FROM  AreaBilOng ABO "
         SR = SR & vbCrLf & "      WHERE"

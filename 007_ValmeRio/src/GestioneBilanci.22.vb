@@ -291,10 +291,10 @@ Partial Module GestioneBilanci
         Daa = Daa & vbCrLf & " ( "
         Daa = Daa & vbCrLf & " ((conti.idmastro = 1 or conti.idmastro = 4) and  "
         ' The second part takes rows with idprogettorendiconto = 10000001 on mastro 1 or 4. It
-        ' also takes any row whose account is listed in AreaBilOng under area 4 or 5, whatever its
-        ' project or mastro.
+        ' also takes mastro 1 or 4 rows whose account is listed in AreaBilOng under area 4 or 5,
+        ' whatever their project.
         Daa = Daa & vbCrLf & " ( P.idprogettorendiconto = 10000001) ) "
-        Daa = Daa & vbCrLf & " Or ( EXISTS"
+        Daa = Daa & vbCrLf & " Or ( (conti.idmastro = 1 or conti.idmastro = 4) and EXISTS"
         Daa = Daa & vbCrLf & " (    SELECT  idconto FROM  AreaBilOng ABO "
         Daa = Daa & vbCrLf & "      WHERE"
         Daa = Daa & vbCrLf & "      ABO.idconto =  P.IdConto"

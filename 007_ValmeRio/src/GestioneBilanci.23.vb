@@ -301,7 +301,7 @@ Partial Module GestioneBilanci
 
         vSQLText = vSQLText & vbCrLf & " ( P.idprogettorendiconto = 10000001) ) "
 
-        vSQLText = vSQLText & vbCrLf & " Or ( EXISTS"
+        vSQLText = vSQLText & vbCrLf & " Or ( (conti.idmastro = 1 or conti.idmastro = 4) and EXISTS"
         vSQLText = vSQLText & vbCrLf & " (    SELECT  idconto FROM  AreaBilOng ABO "
         vSQLText = vSQLText & vbCrLf & "      WHERE"
         vSQLText = vSQLText & vbCrLf & "      ABO.idconto =  P.IdConto"

@@ -264,7 +264,7 @@ Partial Module GestioneBilanci
         ' parentheses.
         Sql = Sql & vbCrLf & " ((conti.idmastro = 1 or conti.idmastro = 4) and  "
         Sql = Sql & vbCrLf & " ( P.idprogettorendiconto = 10000001) ) "
-        Sql = Sql & vbCrLf & " Or ( EXISTS"
+        Sql = Sql & vbCrLf & " Or ( (conti.idmastro = 1 or conti.idmastro = 4) and EXISTS"
         Sql = Sql & vbCrLf & " (    SELECT " & " idconto FROM " & " AreaBilOng ABO "
         Sql = Sql & vbCrLf & "      WHERE"
         Sql = Sql & vbCrLf & "      ABO.idconto = " & " P.IdConto"
