@@ -478,6 +478,7 @@ Partial Class Avvia_Bilanci
             strsql = strsql & vbNewLine & " and  "
             strsql = strsql & vbNewLine & " P.idprogettorendiconto= AreaBilProgetti.idprogetto"
             strsql = strsql & vbNewLine & "  ) "
+            strsql = strsql & vbNewLine & " and AreaBilProgetti.IdAreaBil =" & Id_Area
         End If
         If Not IsNothing.IsNt(C_Stato) Then
             strsql = strsql & vbNewLine & " and ( EXISTS"
@@ -637,6 +638,7 @@ Partial Class Avvia_Bilanci
             strsql = strsql & vbNewLine & " and  "
             strsql = strsql & vbNewLine & " P.idprogettorendiconto= AreaBilProgetti.idprogetto"
             strsql = strsql & vbNewLine & "  ) "
+            strsql = strsql & vbNewLine & " and AreaBilProgetti.IdAreaBil =" & Id_Area
         End If
         If Not IsNothing.IsNt(C_Stato) Then
             strsql = strsql & vbNewLine & " and ( EXISTS"

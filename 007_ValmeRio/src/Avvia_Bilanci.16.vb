@@ -159,6 +159,7 @@ Fl = "Create view EstrazioneBilancioProgetto as ("
             Fl = Fl & vbCrLf & " and  "
             Fl = Fl & vbCrLf & " P.idprogettorendiconto= AreaBilProgetti.idprogetto"
             Fl = Fl & vbCrLf & "  ) "
+            Fl = Fl & vbCrLf & " and AreaBilProgetti.IdAreaBil =" & Id_Area
         End If
         If Not IsNothing.IsNt(C_Stato) Then
             Fl = Fl & vbCrLf & " and ( EXISTS"

@@ -151,6 +151,7 @@ Partial Friend Class Avvia_Bilanci
 
             Str = Str & vbCrLf & " P.idprogettorendiconto= AreaBilProgetti.idprogetto"
             Str = Str & vbCrLf & "  ) "
+            Str = Str & vbCrLf & " and AreaBilProgetti.IdAreaBil =" & Id_Area
         End If
 
 

@@ -173,6 +173,7 @@ Partial Friend Class Avvia_Bilanci
             StringaSql = StringaSql & vbCrLf & " and  "
             StringaSql = StringaSql & vbCrLf & " P.idprogettorendiconto= AreaBilProgetti.idprogetto"
             StringaSql = StringaSql & vbCrLf & "  ) "
+            StringaSql = StringaSql & vbCrLf & " and AreaBilProgetti.IdAreaBil =" & Id_Area
         End If
 
         ' A row is kept when either its office of competence or its administrative office belongs

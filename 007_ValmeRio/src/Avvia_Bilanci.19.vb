@@ -109,6 +109,7 @@ Partial Friend Class Avvia_Bilanci
 				StrSql = StrSql & vbCrLf & " and  "
 				StrSql = StrSql & vbCrLf & " P.idprogettorendiconto= AreaBilProgetti.idprogetto"
 				StrSql = StrSql & vbCrLf & "  ) "
+				StrSql = StrSql & vbCrLf & " and AreaBilProgetti.IdAreaBil =" & Id_Area
 
 
 			End If

@@ -145,6 +145,7 @@ Partial Friend Class Avvia_Bilanci
             appoggioddd = appoggioddd & vbCrLf & " and  "
             appoggioddd = appoggioddd & vbCrLf & " P.idprogettorendiconto= AreaBilProgetti.idprogetto"
             appoggioddd = appoggioddd & vbCrLf & "  ) "
+            appoggioddd = appoggioddd & vbCrLf & " and AreaBilProgetti.IdAreaBil =" & Id_Area
         End If
 
         ' Matches when either the competence office or the administrative office belongs to state

@@ -182,6 +182,7 @@ Partial Friend Class Avvia_Bilanci
             St = St & vbCrLf & " and  "
             St = St & vbCrLf & " P.idprogettorendiconto= AreaBilProgetti.idprogetto"
             St = St & vbCrLf & "  ) "
+            St = St & vbCrLf & " and AreaBilProgetti.IdAreaBil =" & Id_Area
         End If
 
         ' The state matches if either the competence sede or the administrative sede belongs to

@@ -196,6 +196,7 @@ Partial Friend Class Avvia_Bilanci
             StringaSql = StringaSql & vbCrLf & " " & "and  "
             StringaSql = StringaSql & vbCrLf & " " & "P.idprogettorendiconto= AreaBilProgetti.idprogetto"
             StringaSql = StringaSql & vbCrLf & " " & " ) "
+            StringaSql = StringaSql & vbCrLf & " and AreaBilProgetti.IdAreaBil =" & Id_Area
         End If
 
         If Not IsNothing.IsNt(C_Stato) Then

@@ -194,6 +194,7 @@ Partial Module GestioneBilanci
             Daa = Daa & vbCrLf & " and  "
             Daa = Daa & vbCrLf & " P.idprogettorendiconto= AreaBilProgetti.idprogetto"
             Daa = Daa & vbCrLf & "  ) "
+            Daa = Daa & vbCrLf & " and AreaBilProgetti.IdAreaBil =" & Id_Area
         End If
         If IsNt(C_Donor) = False Then
             Daa = Daa & vbCrLf & " and ( EXISTS"

@@ -198,6 +198,7 @@ Partial Module GestioneBilanci
             vSQLText = vSQLText & vbCrLf & " and  "
             vSQLText = vSQLText & vbCrLf & " P.idprogettorendiconto= AreaBilProgetti.idprogetto"
             vSQLText = vSQLText & vbCrLf & " " & " ) "
+            vSQLText = vSQLText & vbCrLf & " and AreaBilProgetti.IdAreaBil =" & Id_Area
         End If
 
         ' The donor is compared with LIKE, so % or _ in C_Donor act as wildcards.

@@ -172,6 +172,7 @@ Partial Module GestioneBilanci
             Sql = Sql & vbCrLf & " and  "
             Sql = Sql & vbCrLf & " P.idprogettorendiconto=" & " AreaBilProgetti.idprogetto"
             Sql = Sql & vbCrLf & "  ) "
+            Sql = Sql & vbCrLf & " and AreaBilProgetti.IdAreaBil =" & Id_Area
         End If
 
         ' Doubling the quotes keeps the donor text inside the literal. Any % or _ in it still acts

@@ -211,6 +211,7 @@ Partial Module GestioneBilanci
             Sql = Sql + vbCrLf + " and  "
             Sql = Sql + vbCrLf + " P.idprogettorendiconto= AreaBilProgetti.idprogetto"
             Sql = Sql + vbCrLf + "  ) "
+            Sql = Sql + vbCrLf + " and AreaBilProgetti.IdAreaBil =" & Id_Area
         End If
 
         If IsNt(C_Donor) = False Then
