@@ -333,7 +333,7 @@ Partial Module StampaRicevuta
             sql = sql & vbCrLf & "  EXISTS"
             sql = sql & vbCrLf & " ("
             sql = sql & vbCrLf & "SELECT  c.idconto FROM  " & NomeContabilità & " AS C "
-            sql = sql & vbCrLf & "inner join conti On " & NomeContabilità & ".idconto = conti.idconto "
+            sql = sql & vbCrLf & "inner join conti On C.idconto = conti.idconto "
 
             sql = sql & vbCrLf & " where ("
             ' Here the cash test is fixed to accounts whose idgruppi starts with 'C.IV.' rather
