@@ -265,7 +265,7 @@ Friend Class Revisione_budget
 	
 	''' <summary>
 	''' Takes the column header dates from the project's 'Revision' rows in DateReport, in IdData
-	''' order. For revision N from 2 to 4, Data_uno gets the date of row N-1 and Data_due that of
+	''' order. For revision N from 2 to 5, Data_uno gets the date of row N-1 and Data_due that of
 	''' row N. For revision 1, Data_due is the first date and Data_uno is the project start date
 	''' when one is set.
 	''' </summary>
@@ -317,6 +317,7 @@ Friend Class Revisione_budget
 					DataR1 = CStr(rrcd0.Fields("iddata").Value)
 					
 				ElseIf N_revisione = 5 Then 
+					rrcd0.MoveNext()
 					rrcd0.MoveNext()
 					rrcd0.MoveNext()
 					DataR2 = CStr(rrcd0.Fields("iddata").Value)
