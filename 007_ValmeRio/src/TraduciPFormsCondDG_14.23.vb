@@ -430,9 +430,9 @@ Partial Module TraduciPFormsCondDG_14
                 RipartizioneSpese.DataGrid1.Columns(1).HeaderText = "Rec. Date"
                 RipartizioneSpese.DataGrid1.Columns(2).HeaderText = "Rep. Date"
                 RipartizioneSpese.DataGrid1.Columns(3).HeaderText = "Description"
-                RipartizioneSpese.DataGrid1.Columns(4).HeaderText = "Project"
-                ' Columns 4 and 5 carry the same heading in every language. Any code that needs to
-                ' tell them apart has to use the index, because the header text is identical.
+                ' Column 4 is the account in the financial view (the expense view hides it), and
+                ' column 5 is the project in the expense view.
+                RipartizioneSpese.DataGrid1.Columns(4).HeaderText = "Account"
                 RipartizioneSpese.DataGrid1.Columns(5).HeaderText = "Project"
 
             Case "ES"
@@ -443,7 +443,7 @@ Partial Module TraduciPFormsCondDG_14
                 ' stop. The EN branch includes that space.
                 RipartizioneSpese.DataGrid1.Columns(2).HeaderText = "Rep.Date"
                 RipartizioneSpese.DataGrid1.Columns(3).HeaderText = "Descripción movimiento"
-                RipartizioneSpese.DataGrid1.Columns(4).HeaderText = "Proyecto"
+                RipartizioneSpese.DataGrid1.Columns(4).HeaderText = "Cuenta"
                 RipartizioneSpese.DataGrid1.Columns(5).HeaderText = "Proyecto"
 
             Case "PO"
@@ -452,7 +452,7 @@ Partial Module TraduciPFormsCondDG_14
                 RipartizioneSpese.DataGrid1.Columns(1).HeaderText = "Data Rec."
                 RipartizioneSpese.DataGrid1.Columns(2).HeaderText = "Rep.Date"
                 RipartizioneSpese.DataGrid1.Columns(3).HeaderText = "Descrição movimento"
-                RipartizioneSpese.DataGrid1.Columns(4).HeaderText = "Projeto"
+                RipartizioneSpese.DataGrid1.Columns(4).HeaderText = "Conta"
                 RipartizioneSpese.DataGrid1.Columns(5).HeaderText = "Projeto"
 
 
@@ -462,7 +462,7 @@ Partial Module TraduciPFormsCondDG_14
                 RipartizioneSpese.DataGrid1.Columns(1).HeaderText = "Date de Rec."
                 RipartizioneSpese.DataGrid1.Columns(2).HeaderText = "Rep.Date"
                 RipartizioneSpese.DataGrid1.Columns(3).HeaderText = "Description de mouvement"
-                RipartizioneSpese.DataGrid1.Columns(4).HeaderText = "Projet"
+                RipartizioneSpese.DataGrid1.Columns(4).HeaderText = "Compte"
                 RipartizioneSpese.DataGrid1.Columns(5).HeaderText = "Projet"
 
             ' This default branch is the only one that uses the Italian abbreviations for the
@@ -473,7 +473,7 @@ Partial Module TraduciPFormsCondDG_14
                 RipartizioneSpese.DataGrid1.Columns(1).HeaderText = "Data Reg."
                 RipartizioneSpese.DataGrid1.Columns(2).HeaderText = "Data Rep."
                 RipartizioneSpese.DataGrid1.Columns(3).HeaderText = "Descrizione movimento"
-                RipartizioneSpese.DataGrid1.Columns(4).HeaderText = "Progetto"
+                RipartizioneSpese.DataGrid1.Columns(4).HeaderText = "Conto"
                 RipartizioneSpese.DataGrid1.Columns(5).HeaderText = "Progetto"
 
         End Select
