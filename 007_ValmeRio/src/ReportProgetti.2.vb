@@ -240,7 +240,13 @@ Partial Friend Class ReportProgetti
 		sql = sql & vbCrLf & " b.idconto = " & Id_contoChiusuraE
 		sql = sql & vbCrLf & " )))  "
 		sql = sql & vbCrLf & " ORDER BY Conti.ContoReport, " & NomeContabilità & ".DataReport, " & NomeContabilità & ".Ref_Nr"
-		EseguiSqlComm(sql)
+		Err.Clear()
+		cn.Execute(sql)
+		If Err.Number <> 0 Then
+			MsgBox(Err.Description)
+			Me.Cursor = System.Windows.Forms.Cursors.Default
+			Exit Sub
+		End If
 		
 		' Links are refreshed so that the Access report reads the newly created view.
 		RefreshLinks()
