@@ -177,7 +177,7 @@ Partial Friend Class S_Partitadoppia_A
     End Sub
 
     Private Sub AccountE_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles accountE.DoubleClick
-
+        On Error Resume Next
         If IsNt(account.Text) = False And IsNt(C_Valuta) = False Then
             ' Recomputes the euro amount from the local amount at the rate for the report date and
             ' the currency named in DataCombo4. Adding 0 turns the text into a number before the
