@@ -369,7 +369,7 @@ Partial Module StampeBilanci1_14
             sql = sql & vbCrLf & " gruppicoge.Sottogruppi,"
             sql = sql & vbCrLf & "  P.IsoValuta,"
             sql = sql & vbCrLf & " contatti.nomesocietà"
-            sql = sql & vbCrLf & " , B.città"
+            If RaggruppaSedeAmm Then sql = sql & vbCrLf & " , B.città"
 
             'giugno 05
             If RaggruppaValuta Then
