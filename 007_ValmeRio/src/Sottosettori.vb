@@ -103,6 +103,7 @@ Friend Class Sottosettori
         StringaExportDataGrid1 = Command.CommandText
         dt_1.Clear()
         dt_1.Load(Command.ExecuteReader)
+        If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
         Command.Dispose()
         DataGrid1.InitializeLifetimeService()
         Dim S As New BindingSource()
@@ -153,6 +154,7 @@ Friend Class Sottosettori
             DataCombo1.Text = CaricaValore("Settori", "tipo", "idsettore", C_settore)
         Else
             C_settore = Nothing
+            DataCombo1.Text = ""
         End If
         If IsNt(DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells(3).Value) = False Then
             Descrizione.Text = CaricaValore("sottosettori", "sottotipo", "IdSottoTipo", C_sottosettore)
@@ -173,6 +175,7 @@ Friend Class Sottosettori
 
         ' A zero or unset C_sottosettore means a new record; otherwise the existing row with that
         ' id is opened and overwritten.
+        On Error GoTo ErrSalvataggio
         If IsNt(C_sottosettore) Then
             sql = "select * from sottosettori "
             ' ADODB cursor type 1 is keyset and lock type 2 is pessimistic, so the recordset can
@@ -194,7 +197,12 @@ Friend Class Sottosettori
         ' The grid is reloaded before the fields are cleared, so the saved row shows up at once.
         Ridimensiona()
         Azzera()
+        Exit Sub
 
+ErrSalvataggio:
+        If rrcd1.State <> 0 AndAlso rrcd1.EditMode <> 0 Then rrcd1.CancelUpdate()
+        Close_rrcd()
+        Risposta = MsgBox(Err.Description, MsgBoxStyle.Critical)
     End Sub
 
     Private Sub Azzera()
