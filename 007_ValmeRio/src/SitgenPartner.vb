@@ -15,7 +15,8 @@ Public Class SitgenPartner
         C_Riga = DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("ID").Value
 
         ' From here on a failing read, such as a null idconto, does not stop the handler. C_Conto
-        ' then keeps its previous value.
+        ' then stays 0.
+        C_Conto = 0
         On Error Resume Next
 
         descrizione.Text = CType(DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("Description").Value, String)
@@ -222,6 +223,7 @@ Public Class SitgenPartner
         Me.Cursor = Cursors.WaitCursor
 
         If IsNothing.IsNt(C_Riga) Then
+            Me.Cursor = Cursors.Default
             Exit Sub
         End If
 
