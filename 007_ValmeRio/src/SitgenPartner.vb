@@ -128,9 +128,8 @@ Public Class SitgenPartner
         sql = sql & vbCrLf & " FROM        conti AS P "
         sql = sql & vbCrLf & " where  "
         sql = sql & vbCrLf & " (IdProgetto = 10000001)"
-        ' This excludes only codes ending in ".0". F8 and F9 also exclude ".00", ".000" and
-        ' ".0000".
-        sql = sql & vbCrLf & " and  not  (contoreport  Like '%" & contoreport$ & "')"
+        ' This excludes codes ending in ".0", ".00", ".000" and ".0000", as F8 and F9 do.
+        sql = sql & vbCrLf & " and  not  (contoreport  Like '%" & contoreport$ & "' OR contoreport Like '%" & contoreport$ & "0' OR contoreport Like '%" & contoreport$ & "00' OR contoreport Like '%" & contoreport$ & "000')"
         sql = sql & " and exists (select idconto from tipoanagrafica where idconto = P.idconto and tipoanagrafica.IdTipoAnagrafica = 19)"
         sql = sql & " ORDER BY "
         sql = sql & " NomeConto"
@@ -229,6 +228,7 @@ Public Class SitgenPartner
 
         ' This works only after a grid row has been double-clicked, since C_Riga comes from there.
         ' The row is opened with a pessimistic lock until Close.
+        On Error GoTo Rilascia
         rrcd1.Open("Select * from TabellaContiUtiliTransfersHq where id = " & C_Riga, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         rrcd1.Fields("idconto").Value = C_Conto
@@ -256,7 +256,15 @@ Public Class SitgenPartner
 
         On Error GoTo 0
         Me.Cursor = Cursors.Default
-
+        Exit Sub
+Rilascia:
+        Dim Errore As Exception = Err.GetException()
+        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        Me.Cursor = Cursors.Default
+        Throw Errore
     End Sub
 
     Private Sub CommandClose_Click(sender As Object, e As EventArgs) Handles CommandClose.Click
