@@ -58,7 +58,7 @@ Partial Friend Class ReportProgetti
 		
 		' Slot 0 holds the project start and slots 1 onward hold report dates in period order.
 		' Later code indexes this by period number.
-		ReDim ArrDate(12)
+		ReDim ArrDate(17)
 		
 		On Error Resume Next
 		rrcd0.Close()
