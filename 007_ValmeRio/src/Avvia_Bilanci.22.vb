@@ -182,6 +182,7 @@ Partial Friend Class Avvia_Bilanci
             St = St & vbCrLf & " and  "
             St = St & vbCrLf & " P.idprogettorendiconto= AreaBilProgetti.idprogetto"
             St = St & vbCrLf & "  ) "
+            St = St & vbCrLf & " and AreaBilProgetti.IdAreaBil =" & Id_Area
         End If
 
         ' The state matches if either the competence sede or the administrative sede belongs to
@@ -294,7 +295,7 @@ Partial Friend Class Avvia_Bilanci
         St = St & vbCrLf & " ( "
         St = St & vbCrLf & " ((conti.idmastro = 1 or conti.idmastro = 4) and  "
         St = St & vbCrLf & " (P.idprogettorendiconto = 10000001) ) "
-        St = St & vbCrLf & " Or ( EXISTS"
+        St = St & vbCrLf & " Or ( (conti.idmastro = 1 or conti.idmastro = 4) and EXISTS"
         St = St & vbCrLf & " (    SELECT  idconto FROM  AreaBilOng ABO "
         St = St & vbCrLf & "      WHERE"
         St = St & vbCrLf & "      ABO.idconto = P.IdConto"

@@ -198,6 +198,7 @@ Partial Module GestioneBilanci
             vSQLText = vSQLText & vbCrLf & " and  "
             vSQLText = vSQLText & vbCrLf & " P.idprogettorendiconto= AreaBilProgetti.idprogetto"
             vSQLText = vSQLText & vbCrLf & " " & " ) "
+            vSQLText = vSQLText & vbCrLf & " and AreaBilProgetti.IdAreaBil =" & Id_Area
         End If
 
         ' The donor is compared with LIKE, so % or _ in C_Donor act as wildcards.
@@ -301,7 +302,7 @@ Partial Module GestioneBilanci
 
         vSQLText = vSQLText & vbCrLf & " ( P.idprogettorendiconto = 10000001) ) "
 
-        vSQLText = vSQLText & vbCrLf & " Or ( EXISTS"
+        vSQLText = vSQLText & vbCrLf & " Or ( (conti.idmastro = 1 or conti.idmastro = 4) and EXISTS"
         vSQLText = vSQLText & vbCrLf & " (    SELECT  idconto FROM  AreaBilOng ABO "
         vSQLText = vSQLText & vbCrLf & "      WHERE"
         vSQLText = vSQLText & vbCrLf & "      ABO.idconto =  P.IdConto"

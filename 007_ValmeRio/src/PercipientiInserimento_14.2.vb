@@ -88,7 +88,7 @@ Partial Friend Class PercipientiInserimento_14
             rrcd1.Update()
             rrcd0.MoveNext()
         End While
-        rrcd1.Close()
+        If rrcd1.State = ObjectStateEnum.adStateOpen Then rrcd1.Close()
         rrcd0.Close()
         ' Amounts that arrived as NULL are set to 0, matching the NOT NULL default 0 of the
         ' scratch table.
@@ -373,6 +373,12 @@ Partial Friend Class PercipientiInserimento_14
                 Eurodepositi.Enabled = True
                 Eurodepositi.Focus()
             End If
+        End If
+    End Sub
+    Private Sub DCBItem_PreviewKeyDown(sender As Object, e As System.Windows.Forms.PreviewKeyDownEventArgs) Handles DCBItem.PreviewKeyDown
+        ' Tab is treated as an input key here so that KeyPress receives it and runs the project check.
+        If e.KeyData = System.Windows.Forms.Keys.Tab Then
+            e.IsInputKey = True
         End If
     End Sub
     Private Sub ComboSede_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ComboSede.Enter

@@ -15,7 +15,8 @@ Public Class SitgenPartner
         C_Riga = DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("ID").Value
 
         ' From here on a failing read, such as a null idconto, does not stop the handler. C_Conto
-        ' then keeps its previous value.
+        ' then stays 0.
+        C_Conto = 0
         On Error Resume Next
 
         descrizione.Text = CType(DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("Description").Value, String)
@@ -127,9 +128,8 @@ Public Class SitgenPartner
         sql = sql & vbCrLf & " FROM        conti AS P "
         sql = sql & vbCrLf & " where  "
         sql = sql & vbCrLf & " (IdProgetto = 10000001)"
-        ' This excludes only codes ending in ".0". F8 and F9 also exclude ".00", ".000" and
-        ' ".0000".
-        sql = sql & vbCrLf & " and  not  (contoreport  Like '%" & contoreport$ & "')"
+        ' This excludes codes ending in ".0", ".00", ".000" and ".0000", as F8 and F9 do.
+        sql = sql & vbCrLf & " and  not  (contoreport  Like '%" & contoreport$ & "' OR contoreport Like '%" & contoreport$ & "0' OR contoreport Like '%" & contoreport$ & "00' OR contoreport Like '%" & contoreport$ & "000')"
         sql = sql & " and exists (select idconto from tipoanagrafica where idconto = P.idconto and tipoanagrafica.IdTipoAnagrafica = 19)"
         sql = sql & " ORDER BY "
         sql = sql & " NomeConto"
@@ -222,11 +222,13 @@ Public Class SitgenPartner
         Me.Cursor = Cursors.WaitCursor
 
         If IsNothing.IsNt(C_Riga) Then
+            Me.Cursor = Cursors.Default
             Exit Sub
         End If
 
         ' This works only after a grid row has been double-clicked, since C_Riga comes from there.
         ' The row is opened with a pessimistic lock until Close.
+        On Error GoTo Rilascia
         rrcd1.Open("Select * from TabellaContiUtiliTransfersHq where id = " & C_Riga, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         rrcd1.Fields("idconto").Value = C_Conto
@@ -254,7 +256,15 @@ Public Class SitgenPartner
 
         On Error GoTo 0
         Me.Cursor = Cursors.Default
-
+        Exit Sub
+Rilascia:
+        Dim Errore As Exception = Err.GetException()
+        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        Me.Cursor = Cursors.Default
+        Throw Errore
     End Sub
 
     Private Sub CommandClose_Click(sender As Object, e As EventArgs) Handles CommandClose.Click
