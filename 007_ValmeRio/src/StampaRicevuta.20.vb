@@ -68,7 +68,7 @@ Partial Module StampaRicevuta
             sql = sql & vbCrLf & " ("
             sql = sql & vbCrLf & "SELECT  C.idconto FROM  " & NomeContabilità & " AS C "
             sql = sql & vbCrLf & " where ("
-            sql = sql & vbCrLf & " conti.idconto =" & Id_ContoProventiCParte()
+            sql = sql & vbCrLf & " C.idconto =" & Id_ContoProventiCParte()
             sql = sql & vbCrLf & ")"
             sql = sql & vbCrLf & " and  "
             sql = sql & vbCrLf & " ("
