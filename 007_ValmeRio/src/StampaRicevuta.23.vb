@@ -188,7 +188,7 @@ Partial Module StampaRicevuta
             ' The parentheses keep anything added from Stringa_Unione bound to the project test,
             ' separate from the other AND filters.
             sql = sql & vbCrLf & " ("
-            sql = sql & vbCrLf & " idprogettorendiconto = " & Id_Progetto
+            sql = sql & vbCrLf & " idprogettorendiconto = " & C_Progetto
             If S_Unione Then
                 sql = sql & Stringa_Unione
             End If
