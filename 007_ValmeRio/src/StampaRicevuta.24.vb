@@ -146,16 +146,16 @@ Partial Module StampaRicevuta
         sql = sql & vbCrLf & " or"
         sql = sql & vbCrLf & " b.idconto = " & Id_contoChiusuraE()
         sql = sql & vbCrLf & "))) "
-        sql = sql & vbCrLf & "   )>" & C_Importo
+        sql = sql & vbCrLf & "   )>" & C_Importo.ToString(System.Globalization.CultureInfo.InvariantCulture)
 
-        ' From here any error jumps to lbErr, which resumes at Exit Sub. A failing CREATE VIEW
-        ' leaves no view and raises nothing.
+        ' From here any error jumps to lbErr, which raises it again to the caller. A failing
+        ' CREATE VIEW leaves no view and the error is passed on.
         On Error GoTo lbErr
 
         cn.Execute(sql)
         Exit Sub
 lbErr:
-        Resume Next
+        Err.Raise(Err.Number, Err.Source, Err.Description)
 
     End Sub
 
@@ -208,7 +208,7 @@ lbErr:
 
         ' Row 2 is reformatted whatever r is, so repeated calls are harmless but redundant.
         xlSheet.Range("A2:" & Lettera(Colonne) & "2").Select()
-        xlSheet.Selection.NumberFormat = "m/d/yyyy"
+        MyXl.Application.Selection.NumberFormat = "m/d/yyyy"
 
 
         ' Reselect row r because the formats below act on the current Selection, and the previous
