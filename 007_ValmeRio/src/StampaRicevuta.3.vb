@@ -500,9 +500,13 @@ Errore:
             End If
             .Close()
         End With
-' Success also reaches this label. Either way the function returns the value it holds, which is 0
-' unless the total was read, and no message is shown.
+        ' This keeps the success path from falling into the handler.
+        Exit Function
+' An error shows its message and closes the recordset if it is still open. The function then
+' returns the value it holds, which is 0 unless the total was read.
 Errore:
+        MsgBox(Err.Description)
+        If rc.State = ADODB.ObjectStateEnum.adStateOpen Then rc.Close()
         Exit Function
         Resume Next
     End Function
@@ -554,7 +558,10 @@ Errore:
             End If
             .Close()
         End With
+        Exit Function
 Errore:
+        MsgBox(Err.Description)
+        If rc.State = ADODB.ObjectStateEnum.adStateOpen Then rc.Close()
         Exit Function
         Resume Next
     End Function
