@@ -55,10 +55,11 @@ Partial Module StampaRicevuta
             .Close()
         End With
         Exit Function
-' Each error resumes at the next statement. The result keeps the value already assigned, 0 unless
-' Totale was read.
+' An error shows its message and closes the shared recordset when it is open. The result keeps
+' the value already assigned, 0 unless Totale was read.
 Errore:
-        Resume Next
+        MsgBox(Err.Description)
+        If (rc.State And ObjectStateEnum.adStateOpen) <> 0 Then rc.Close()
     End Function
 
     ''' <summary>
@@ -100,7 +101,8 @@ Errore:
         End With
         Exit Function
 Errore:
-        Resume Next
+        MsgBox(Err.Description)
+        If (rc.State And ObjectStateEnum.adStateOpen) <> 0 Then rc.Close()
     End Function
 
     ''' <summary>
@@ -151,7 +153,8 @@ Errore:
         End With
         Exit Function
 Errore:
-        Resume Next
+        MsgBox(Err.Description)
+        If (rc.State And ObjectStateEnum.adStateOpen) <> 0 Then rc.Close()
     End Function
 
 
@@ -262,7 +265,8 @@ Errore:
         End With
         Exit Function
 Errore:
-        Resume Next
+        MsgBox(Err.Description)
+        If (rc.State And ObjectStateEnum.adStateOpen) <> 0 Then rc.Close()
     End Function
 
     ''' <summary>
@@ -307,14 +311,16 @@ Errore:
 
         With rc
             On Error GoTo Errore
-Errore:
             .Open(Ssql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockReadOnly, -1)
             If .EOF = False Then
                 If IsNt(.Fields("Totale").Value) = False Then F_ImportiForfaitTotaleSinoA = .Fields("Totale").Value
             End If
             .Close()
         End With
-
+        Exit Function
+Errore:
+        MsgBox(Err.Description)
+        If (rc.State And ObjectStateEnum.adStateOpen) <> 0 Then rc.Close()
     End Function
     ''' <summary>
     ''' Own cash income for a project: Avere minus Dare on the own-income account, matched by
@@ -327,9 +333,9 @@ Errore:
 
         With rc
             Ssql = "SELECT "
-            ' The outer FROM names partitadoppia directly, while the subquery uses
-            ' NomeContabilità.
-            Ssql = Ssql & vbCrLf & " SUM( AvereRendiconto-DareRendiconto) as Totale from partitadoppia M"
+            ' Both the outer FROM and the subquery use NomeContabilità.
+            If IsNt(NomeContabilità) = True Then NomeContabilità = "Partitadoppia"
+            Ssql = Ssql & vbCrLf & " SUM( AvereRendiconto-DareRendiconto) as Totale from " & NomeContabilità & " M"
 
             Ssql = Ssql & vbCrLf & " WHERE  "
 
@@ -370,9 +376,10 @@ Errore:
     Function F_ProventiProgettiRealizzati(ByRef C_Progetto As Double, Optional ByRef Anno As Integer = 0) As Double
         F_ProventiProgettiRealizzati = 0
         If IsNt(C_Progetto) Then Exit Function
+        If IsNt(NomeContabilità) = True Then NomeContabilità = "Partitadoppia"
         With rc
             Ssql = "SELECT "
-            Ssql = Ssql & vbCrLf & " SUM( AvereRendiconto-DareRendiconto) as Totale from partitadoppia M"
+            Ssql = Ssql & vbCrLf & " SUM( AvereRendiconto-DareRendiconto) as Totale from " & NomeContabilità & " M"
             Ssql = Ssql & vbCrLf & " WHERE  "
             Ssql = Ssql & " m.idconto= " & Id_ContoProventi()
             Ssql = Ssql & vbCrLf & " and "
