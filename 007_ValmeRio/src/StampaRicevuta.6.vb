@@ -405,8 +405,8 @@ Errori:
             ' Drops transactions that post to the transitory account. F_UsaCaEconomico decides
             ' which of the two transitory ids is used.
             sql = " and not exists (select numerotransazione from partitadoppia b"
-            sql = sql & vbCrLf & " where b.numerotransazione = partitadoppia.numerotransazione "
-            sql = sql & vbCrLf & " and b.idsede = partitadoppia.idsede "
+            sql = sql & vbCrLf & " where b.numerotransazione = " & NomeContabilità & ".numerotransazione "
+            sql = sql & vbCrLf & " and b.idsede = " & NomeContabilità & ".idsede "
 
             If F_UsaCaEconomico() = True Then
                 sql = sql & vbCrLf & " and b.idconto = " & F_IdContoTransitorioE()
@@ -417,8 +417,8 @@ Errori:
 
             ' Drops transactions that post to the opening or either closing account.
             sql = sql & vbCrLf & " and not exists (select numerotransazione from partitadoppia b"
-            sql = sql & vbCrLf & " where b.numerotransazione = partitadoppia.numerotransazione "
-            sql = sql & vbCrLf & " and b.idsede = partitadoppia.idsede "
+            sql = sql & vbCrLf & " where b.numerotransazione = " & NomeContabilità & ".numerotransazione "
+            sql = sql & vbCrLf & " and b.idsede = " & NomeContabilità & ".idsede "
             sql = sql & vbCrLf & " and ("
 
             sql = sql & vbCrLf & " b.idconto = " & Id_contoApertura()
@@ -472,8 +472,8 @@ Errori:
             End If
 
             sql = " and not exists (select numerotransazione from partitadoppia b"
-            sql = sql & vbCrLf & " where b.numerotransazione = partitadoppia.numerotransazione "
-            sql = sql & vbCrLf & " and b.idsede = partitadoppia.idsede "
+            sql = sql & vbCrLf & " where b.numerotransazione = " & NomeContabilità & ".numerotransazione "
+            sql = sql & vbCrLf & " and b.idsede = " & NomeContabilità & ".idsede "
 
             If F_UsaCaEconomico() = True Then
                 sql = sql & vbCrLf & " and b.idconto = " & F_IdContoTransitorioE()
@@ -483,8 +483,8 @@ Errori:
             sql = sql & vbCrLf & ")"
 
             sql = sql & vbCrLf & " and not exists (select numerotransazione from partitadoppia b"
-            sql = sql & vbCrLf & " where b.numerotransazione = partitadoppia.numerotransazione "
-            sql = sql & vbCrLf & " and b.idsede = partitadoppia.idsede "
+            sql = sql & vbCrLf & " where b.numerotransazione = " & NomeContabilità & ".numerotransazione "
+            sql = sql & vbCrLf & " and b.idsede = " & NomeContabilità & ".idsede "
             sql = sql & vbCrLf & " and ("
 
             sql = sql & vbCrLf & " b.idconto = " & Id_contoApertura()
