@@ -272,9 +272,9 @@ erroreLettura:
             Ssql = Ssql & vbCrLf & ") "
         End If
 
-        ' Any error from here on jumps back to TornaQuiRA and runs Open again. There is no retry
-        ' limit, so the call returns only once the query opens and is read without error.
-        On Error GoTo TornaQuiRA
+        ' Any error from here on is shown to the user, the recordset is closed if it is open, and
+        ' the result stays 0.
+        On Error GoTo erroreLettura
 TornaQuiRA:
         Rf.Open(Ssql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockReadOnly)
 
@@ -284,6 +284,12 @@ TornaQuiRA:
             End If
         End If
         Rf.Close()
+        Rf = Nothing
+
+        Exit Function
+erroreLettura:
+        MsgBox(Err.Description)
+        If Rf.State <> ObjectStateEnum.adStateClosed Then Rf.Close()
         Rf = Nothing
 
     End Function
@@ -356,8 +362,8 @@ TornaQuiRA:
             Ssql = Ssql & " Z.idconto = " & Id_contoChiusuraP()
             Ssql = Ssql & vbCrLf & " ))) "
         End If
-        ' Errors jump back to TornaQuiRA and the query is opened again, with no limit on retries.
-        On Error GoTo TornaQuiRA
+        ' Errors are shown to the user, the recordset is closed if it is open, and the result stays 0.
+        On Error GoTo erroreLettura
 TornaQuiRA:
         Rf.Open(Ssql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
@@ -367,6 +373,12 @@ TornaQuiRA:
             End If
         End If
         Rf.Close()
+        Rf = Nothing
+
+        Exit Function
+erroreLettura:
+        MsgBox(Err.Description)
+        If Rf.State <> ObjectStateEnum.adStateClosed Then Rf.Close()
         Rf = Nothing
 
     End Function
@@ -422,9 +434,9 @@ TornaQuiRA:
         Ssql = Ssql & " Z.idconto = " & Id_contoChiusuraP()
         Ssql = Ssql & vbCrLf & " ))) "
 
-        ' Errors jump back to TornaQui, so every retry also passes the same text to
-        ' SalvaInTxtComando again before reopening.
-        On Error GoTo TornaQui
+        ' The query text is passed to SalvaInTxtComando before it is opened. Errors are shown to
+        ' the user and the result stays 0.
+        On Error GoTo erroreLettura
 TornaQui:
         SalvaInTxtComando(Ssql)
         Rf.Open(Ssql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
@@ -435,6 +447,12 @@ TornaQui:
             End If
         End If
         Rf.Close()
+        Rf = Nothing
+
+        Exit Function
+erroreLettura:
+        MsgBox(Err.Description)
+        If Rf.State <> ObjectStateEnum.adStateClosed Then Rf.Close()
         Rf = Nothing
 
     End Function
@@ -495,9 +513,8 @@ TornaQui:
         Ssql = Ssql & vbCrLf & " and  (c.idgruppi like 'C.IV%' )"
         Ssql = Ssql & vbCrLf & ")) "
 
-        ' This replaces the erroreLettura handler set above, so a failing Open is retried at
-        ' tornaQua instead of being shown to the user.
-        On Error GoTo tornaQua
+        ' A failing Open goes to the erroreLettura handler and is shown to the user.
+        On Error GoTo erroreLettura
 tornaQua:
         Rf.Open(Ssql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockReadOnly)
 
