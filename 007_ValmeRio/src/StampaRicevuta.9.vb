@@ -147,7 +147,7 @@ Errore:
         Ssql = Ssql & vbCrLf & "  or"
         Ssql = Ssql & vbCrLf & "  b.idconto = " & Id_contoChiusuraE()
         Ssql = Ssql & vbCrLf & "  or"
-        Ssql = Ssql & vbCrLf & "  b.idconto = " & Id_contoChiusuraE()
+        Ssql = Ssql & vbCrLf & "  b.idconto = " & Id_contoChiusuraP()
         Ssql = Ssql & vbCrLf & " )))  "
         On Error GoTo errore
         Rs.Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
@@ -245,7 +245,8 @@ errore:
 
         MsgBox(Err.Description)
 
-        Resume Next
+        If Rs.State = ADODB.ObjectStateEnum.adStateOpen Then Rs.Close()
+        Exit Function
 
 
     End Function
