@@ -137,10 +137,9 @@ Partial Module StampaRicevutaValuta
                 sql = sql & vbNewLine & " PartitadoppiaValuta.idprogettorendiconto,"
             End If
             sql = sql & vbNewLine & " gruppicoge.IDMacro"
-            ' This part and the next must have the same 22 columns in the same order. UNION also
-            ' drops rows that are identical in every column, including identical movements within
-            ' the period.
-            sql = sql & vbNewLine & " UNION "
+            ' This part and the next must have the same 22 columns in the same order. UNION ALL
+            ' keeps every row, including identical movements within the period.
+            sql = sql & vbNewLine & " UNION ALL "
         End If
 
 
@@ -306,7 +305,7 @@ L0:
         sql = sql & vbNewLine & " And "
         sql = sql & vbNewLine & " ( PartitadoppiaValuta.idgruppo = " & C_Gruppo
         sql = sql & vbNewLine & " )"
-        sql = sql & vbNewLine & " Union"
+        sql = sql & vbNewLine & " Union All"
         sql = sql & vbNewLine & " SELECT "
         sql = sql & vbNewLine & " 0 , "
         sql = sql & vbNewLine & " idgruppo, "
@@ -316,7 +315,7 @@ L0:
         sql = sql & vbNewLine & " DataReport, "
         sql = sql & vbNewLine & " Description, "
         ' Counter-entry amounts are zeroed so that totals over this view count only the account's
-        ' own lines. Identical counter-entry rows collapse into one under UNION.
+        ' own lines. Identical counter-entry rows are all kept under UNION ALL.
         sql = sql & vbNewLine & " 0, 0,  "
         sql = sql & vbNewLine & " idprogettorendiconto, "
         sql = sql & vbNewLine & " NumeroTransazione,"
