@@ -19,8 +19,8 @@ Partial Module StampaRicevutaValuta
         rrcd0.Open(TblInput, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         C_Stato = rrcd0("IdStato").Value
         rrcd0.Close()
-        ' From here on every error is ignored. A missing view on the drop is expected, but a
-        ' failing CREATE also returns without any error and leaves no view.
+        ' From here until the CREATE every error is ignored. A missing view on the drop is
+        ' expected, while a failing CREATE shows its message.
         On Error Resume Next
         ' The drop runs as its own command because SQL Server requires CREATE VIEW to be the only
         ' statement in its batch.
@@ -268,6 +268,10 @@ Partial Module StampaRicevutaValuta
         sql = sql & vbCrLf & " group by  "
         sql = sql & vbCrLf & "PartitadoppiaValuta.IDConto "
 
+        On Error GoTo L0
         cn.Execute(sql)
+        Exit Sub
+L0:
+        MsgBox(Err.Description)
     End Sub
 End Module
