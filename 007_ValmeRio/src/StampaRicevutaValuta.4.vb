@@ -7,15 +7,15 @@ Partial Module StampaRicevutaValuta
     ''' </summary>
     Public Sub StampaValutaBudgetSpeseYear(ByRef Nome_tabella As String, ByRef N_revisione As Integer, ByRef N_Interim As Integer, ByRef DateArray() As Date, ByRef DataFine As Date, ByRef Mese As Integer)
 
-        ' Lets the drop fail when the view does not exist yet. It also hides every later error,
-        ' including a failed CREATE VIEW, which then leaves no view behind since the drop already
-        ' ran.
+        ' Lets the drop fail when the view does not exist yet. Error handling is reset right after
+        ' the drop, so later errors, a failed CREATE VIEW included, reach the caller.
         On Error Resume Next
 
         ' The view is dropped and recreated on each call, so the date ranges and the number of
         ' columns are fixed into its definition.
         sql = "drop view PreparaStampaSpeseYear"
         cn.Execute(sql)
+        On Error GoTo 0
         sql = " CREATE VIEW [PreparaStampaSpeseYear] AS "
 
         sql = sql & vbCrLf & " SELECT TOP 100 PERCENT "
@@ -314,7 +314,7 @@ Partial Module StampaRicevutaValuta
                 sql = sql & vbCrLf & " DataReport between " & StringaData(DataI)
             End If
 
-            DataI = DateSerial(Year(DataI), Mese + 1, 0)
+            DataI = DateSerial(Year(DataI) + If(Month(DataI) > Mese, 1, 0), Mese + 1, 0)
             sql = sql & vbCrLf & " and " & StringaData(DataI)
 
             sql = sql & vbCrLf & " and (NOT EXISTS"
@@ -336,14 +336,14 @@ Partial Module StampaRicevutaValuta
             sql = sql & vbCrLf & " FROM PartitadoppiaValuta "
             sql = sql & vbCrLf & " where PartitadoppiaValuta.IDConto = " & Nome_tabella & ".IDConto "
             sql = sql & vbCrLf & " and "
-            DataI = DateSerial(Year(DataI), Month(DataI), Day(DataI) + 1)
+            DataI = DateSerial(Year(DataI) - 1, Mese + 1, 1)
             If Not DataRep Then
                 sql = sql & vbCrLf & " datatransazione between " & StringaData(DataI)
             Else
                 sql = sql & vbCrLf & " DataReport between " & StringaData(DataI)
             End If
 
-            DataI = DateSerial(Year(DataI), Mese + 1, 0)
+            DataI = DateSerial(Year(DataI) + If(Month(DataI) > Mese, 1, 0), Mese + 1, 0)
             sql = sql & vbCrLf & " and " & StringaData(DataI)
 
             sql = sql & vbCrLf & " and (NOT EXISTS"
