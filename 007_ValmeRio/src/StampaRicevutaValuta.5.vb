@@ -8,8 +8,8 @@ Partial Module StampaRicevutaValuta
     ''' </summary>
     Sub StampaValutaBudgetSpese(ByRef Nome_tabella As String, ByRef N_revisione As Integer, ByRef N_Interim As Integer, ByRef DateArray() As Date, ByRef DataFine As Date)
 
-        ' Every later error is ignored too, so the drops succeed when the views are missing, and a
-        ' failed CREATE VIEW leaves no view and raises nothing to the caller.
+        ' Errors are ignored only while dropping, so the drops succeed when the views are missing,
+        ' and a failed CREATE VIEW shows its message.
         On Error Resume Next
 
         ' Both views are dropped and rebuilt on each call, so their columns follow the N_Interim
@@ -20,6 +20,7 @@ Partial Module StampaRicevutaValuta
 
         sql = "drop view PreparaStampaSpese"
         cn.Execute(sql)
+        On Error GoTo L0
 
         sql = " CREATE VIEW [PreparaStampaSpeseTmp] AS "
         sql = sql & vbNewLine & " SELECT TOP 100 PERCENT "
@@ -433,7 +434,9 @@ Partial Module StampaRicevutaValuta
         sql = sql & vbNewLine & " O_Contribution "
 
         cn.Execute(sql)
-
+        Exit Sub
+L0:
+        MsgBox(Err.Description)
     End Sub
 
 End Module
