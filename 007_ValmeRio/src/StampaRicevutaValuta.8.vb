@@ -23,7 +23,7 @@ Partial Module StampaRicevutaValuta
         stringa = stringa & "SELECT  * FROM  PartitadoppiaValuta AS C "
         stringa = stringa & " left JOIN contatti "
         stringa = stringa & " ON C.IDcontatto = contatti.IDcontatto"
-        stringa = stringa & " INNER JOIN gruppicoge ON gruppicoge.IDGruppo= PartitadoppiaValuta_1.idgruppo"
+        stringa = stringa & " INNER JOIN gruppicoge ON gruppicoge.IDGruppo= C.idgruppo"
         stringa = stringa & " where "
         stringa = stringa & "("
         stringa = stringa & "("
@@ -77,8 +77,10 @@ Partial Module StampaRicevutaValuta
         If IsNothing.IsNt(DataInizio) Or IsNothing.IsNt(DataFine) Then Exit Sub
 
         ' CREATE VIEW fails when the view already exists, so it is dropped first.
+        On Error Resume Next
         sql = "drop view StampaBilancioSpesoLoco"
         cn.Execute(sql)
+        On Error GoTo 0
         ApriDbSede.Stringa = VerificaEsistenzaBudget.F_TabBudget(Id_Progetto)
         sql = " CREATE VIEW [StampaBilancioSpesoLoco] AS "
         sql = sql & vbCrLf & " SELECT TOP 100 PERCENT "
@@ -99,7 +101,7 @@ Partial Module StampaRicevutaValuta
         sql = sql & vbCrLf & " OrdineBilancio INNER JOIN gruppicoge ON OrdineBilancio.IDMacroContiCoge = gruppicoge.IDMacro"
         sql = sql & vbCrLf & " ) "
         sql = sql & vbCrLf & " INNER JOIN PartitadoppiaValuta ON gruppicoge.IDGruppo = PartitadoppiaValuta.idgruppo"
-        sql = sql & vbCrLf & " INNER JOIN PartitadoppiaValuta ON PartitadoppiaValuta.idsedecompetenza = elencosedi.idsede"
+        sql = sql & vbCrLf & " INNER JOIN elencosedi ON PartitadoppiaValuta.idsedecompetenza = elencosedi.idsede"
         sql = sql & vbCrLf & " WHERE "
         sql = sql & vbCrLf & " (("
         sql = sql & vbCrLf & " (PartitadoppiaValuta.DataTransazione) "
@@ -119,6 +121,7 @@ Partial Module StampaRicevutaValuta
         sql = sql & vbCrLf & " gruppicoge.Sottogruppi, "
         sql = sql & vbCrLf & " gruppicoge.Dettagli"
         sql = sql & vbCrLf & ", gruppicoge.idgruppo "
+        cn.Execute(sql)
 
     End Sub
 
@@ -246,7 +249,7 @@ Partial Module StampaRicevutaValuta
         sql = sql & vbCrLf & " or"
         sql = sql & vbCrLf & " b.idconto = " & Funzioni_leggi_conto_fornitori.Id_contoChiusuraP
         sql = sql & vbCrLf & "))) "
-        sql = sql & vbCrLf & "   )>" & C_Importo
+        sql = sql & vbCrLf & "   )>" & C_Importo.ToString(System.Globalization.CultureInfo.InvariantCulture)
 
         ' Any error while creating the view resumes at the next statement, and the sub returns
         ' normally.
