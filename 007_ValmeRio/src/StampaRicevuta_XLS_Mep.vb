@@ -17,22 +17,22 @@ Partial Module StampaRicevuta
         MyXl.Application.Cells(4, 3).Value = "Curr"
 
         MyXl.Application.Cells(4, 4).Value = "Global Budget"
-        Stringa = "=Somma(" & Lettera(4) & "7:" & Lettera(4) & "700)"
+        Stringa = "=SUM(" & Lettera(4) & "7:" & Lettera(4) & "700)"
         MyXl.Application.Cells(6, 4).Value = Stringa
 
         MyXl.Application.Cells(4, 5).Value = "Spent"
-        Stringa = "=Somma(" & Lettera(5) & "7:" & Lettera(5) & "700)"
+        Stringa = "=SUM(" & Lettera(5) & "7:" & Lettera(5) & "700)"
         MyXl.Application.Cells(6, 5).Value = Stringa
 
         MyXl.Application.Cells(4, 6).Value = "Unspent"
-        Stringa = "=Somma(" & Lettera(6) & "7:" & Lettera(6) & "700)"
+        Stringa = "=SUM(" & Lettera(6) & "7:" & Lettera(6) & "700)"
         MyXl.Application.Cells(6, 6).Value = Stringa
 
         Col = 6
         Rig = 4
         ' NumRighe is the index of the last sheet column. For a 12-month range it is 12*2 + 6
         ' fixed + 4 totals = 34.
-        NumRighe = Int(DateDiff(DateInterval.Month, DataAvvio, DataClose)) + 1
+        NumRighe = Int(DateDiff(DateInterval.Month, DataAvvio, DataClose.AddDays(1)))
         NumRighe = (NumRighe * 2)
         NumRighe = NumRighe + 6 + 2 + 1 + 1
 
@@ -59,7 +59,7 @@ Partial Module StampaRicevuta
             Stringa = Lettera(Col) & Rig & ":" & Lettera(Col + 1) & Rig
             MyXl.Application.Range(Stringa).Select()
 
-            ' From here on, errors are ignored, including a failed merge.
+            ' From here until the row loop, errors are ignored, including a failed merge.
             On Error Resume Next
             MyXl.Application.Selection.Merge()
             With MyXl.Application.Selection
@@ -77,33 +77,33 @@ Partial Module StampaRicevuta
 
             MyXl.Application.Cells(Rig + 1, Col).Value = "Prev"
             ' Column totals on row 6 add up only rows 7 to 700.
-            Stringa = "=Somma(" & Lettera(Col) & "7:" & Lettera(Col) & "700)"
+            Stringa = "=SUM(" & Lettera(Col) & "7:" & Lettera(Col) & "700)"
             MyXl.Application.Cells(Rig + 2, Col).Value = Stringa
             Col = Col + 1
             MyXl.Application.Cells(Rig + 1, Col).Value = "Spent"
 
-            Stringa = "=Somma(" & Lettera(Col) & "7:" & Lettera(Col) & "700)"
+            Stringa = "=SUM(" & Lettera(Col) & "7:" & Lettera(Col) & "700)"
             MyXl.Application.Cells(Rig + 2, Col).Value = Stringa
         End While
 
         Col = Col + 1
         MyXl.Application.Cells(Rig + 1, Col).Value = "Total Prev"
-        Stringa = "=Somma(" & Lettera(Col) & "7:" & Lettera(Col) & "700)"
+        Stringa = "=SUM(" & Lettera(Col) & "7:" & Lettera(Col) & "700)"
         MyXl.Application.Cells(Rig + 2, Col).Value = Stringa
 
         Col = Col + 1
         MyXl.Application.Cells(Rig + 1, Col).Value = "Total Spent"
-        Stringa = "=Somma(" & Lettera(Col) & "7:" & Lettera(Col) & "700)"
+        Stringa = "=SUM(" & Lettera(Col) & "7:" & Lettera(Col) & "700)"
         MyXl.Application.Cells(Rig + 2, Col).Value = Stringa
 
         Col = Col + 1
         MyXl.Application.Cells(Rig + 1, Col).Value = "Balance"
-        Stringa = "=Somma(" & Lettera(Col) & "7:" & Lettera(Col) & "700)"
+        Stringa = "=SUM(" & Lettera(Col) & "7:" & Lettera(Col) & "700)"
         MyXl.Application.Cells(Rig + 2, Col).Value = Stringa
 
         Col = Col + 1
         MyXl.Application.Cells(Rig + 1, Col).Value = "UnPlanned"
-        Stringa = "=Somma(" & Lettera(Col) & "7:" & Lettera(Col) & "700)"
+        Stringa = "=SUM(" & Lettera(Col) & "7:" & Lettera(Col) & "700)"
         MyXl.Application.Cells(Rig + 2, Col).Value = Stringa
 
         ' Row 7 is formatted, but the loop adds one before writing, so data starts on row 8.
@@ -117,9 +117,9 @@ Partial Module StampaRicevuta
         rrD = 0
 
         While rrcd1.EOF = False
-            ' L0 resumes at the next statement, so a failing cell write or field read is skipped
-            ' and the row goes on.
-            On Error GoTo L0
+            ' Errors are not ignored inside the row loop, so a failing cell write or field read
+            ' stops the sheet instead of writing the row.
+            On Error GoTo 0
             conto = rrcd1.Fields("idconto").Value
             RigaFor = 0
             Col = 0
@@ -230,11 +230,11 @@ Partial Module StampaRicevuta
             MyXl.Application.Cells(Rig, Col).Value = Stringa
             Col = Col + 1
             MyXl.Application.Cells(Rig, Col).Select()
-            Stringa = "=AA" & Rig & "-AB" & Rig
+            Stringa = "=" & Lettera(Col - 2) & Rig & "-" & Lettera(Col - 1) & Rig
             MyXl.Application.Cells(Rig, Col).Value = Stringa
             Col = Col + 1
             MyXl.Application.Cells(Rig, Col).Select()
-            Stringa = "=D" & Rig & "-AA" & Rig
+            Stringa = "=D" & Rig & "-" & Lettera(Col - 3) & Rig
             MyXl.Application.Cells(Rig, Col).Value = Stringa
 
             rrcd1.MoveNext()
