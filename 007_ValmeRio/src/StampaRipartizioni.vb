@@ -17,7 +17,6 @@ Friend Class StampaRipartizioni
     Dim pos As Integer
 
     Private Sub Command1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command1.Click
-        Me.Cursor = System.Windows.Forms.Cursors.AppStarting
         ' Both dates must be present and parseable, so the CDate calls in the query text cannot
         ' fail.
         If IsNt(Datainizio.Text) Then
@@ -34,6 +33,7 @@ Friend Class StampaRipartizioni
         If Not IsDate(Datafine.Text) Then
             Exit Sub
         End If
+        Me.Cursor = System.Windows.Forms.Cursors.AppStarting
 
         ' Every DDL step below may fail by design: the drop when the table is absent, the create
         ' when it still exists, each ALTER when the column is already there. Resume Next lets the
@@ -53,6 +53,7 @@ Friend Class StampaRipartizioni
         sql = sql & vbCrLf & " IdSedeOrigine int NULL,"
         sql = sql & vbCrLf & " IdConto int NULL,"
         sql = sql & vbCrLf & " Importo Decimal (18,2) NULL ,"
+        sql = sql & vbCrLf & " Totale Decimal (18,2) NULL ,"
         sql = sql & vbCrLf & " DataTransazione smalldatetime NULL,"
         sql = sql & vbCrLf & " Descrizione nvarchar(100) NULL"
         sql = sql & vbCrLf & " )"
@@ -127,6 +128,12 @@ Friend Class StampaRipartizioni
         On Error GoTo ErrOpen
         rrcd0.Open(sql, cn, _
               CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+        If rrcd0.State = ObjectStateEnum.adStateClosed Then
+            rrcd1.Close()
+            Call Close_rrcd()
+            Me.Cursor = System.Windows.Forms.Cursors.Default
+            Exit Sub
+        End If
 
         If rrcd0.EOF = False Then
 
