@@ -133,11 +133,12 @@ Partial Module StampeBilanci1_14
         ' Keeps only contacts whose euro balance is not zero. If both euro sums are null, the
         ' comparison is unknown and the contact is dropped as well.
         sql = sql & vbCrLf & " having not Sum( P.EuroDepositi) = Sum( P.EuroPrelievi)"
-        ' The handler resumes at the next line, so a failing CREATE VIEW is not reported.
+        ' A failing CREATE VIEW is shown, then the handler resumes at the next line.
         On Error GoTo errore
-        ModuliUniversali.EseguiSqlComm(sql)
+        cn.Execute(sql)
         Exit Sub
 errore:
+        MsgBox(Err.Description)
         Resume Next
 
     End Sub
@@ -414,7 +415,7 @@ Errore:
     ''' </summary>
     Sub CreaStampa(ByRef NumeroAcquisto As Integer)
 
-        ' This covers the whole method, so a failing CREATE is also ignored.
+        ' This covers the drop and the building of the SQL; the CREATE has its own handler.
         On Error Resume Next
 
         sql = "drop view StampaRicevuta"
@@ -469,7 +470,12 @@ Errore:
         sql = sql & vbCrLf & " Where (Acquisti.IdAcquisto = " & NumeroAcquisto
         sql = sql & vbCrLf & " )"
 
-        ModuliUniversali.EseguiSqlComm(sql)
+        On Error GoTo Errore
+        cn.Execute(sql)
+        Exit Sub
+
+Errore:
+        MsgBox(Err.Description)
     End Sub
 
 End Module
