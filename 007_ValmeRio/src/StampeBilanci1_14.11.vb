@@ -13,7 +13,7 @@ Partial Module StampeBilanci1_14
         Dim rc As New ADODB.Recordset
         With rc
             .Open("stamparicevutabusta", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-            If Not .EOF Then
+            If .State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not .EOF Then
                 NonEsiste = False
             End If
             .Close()
@@ -415,6 +415,8 @@ errore_primo:
                 ' DataFine must then also be a date CDate accepts. BETWEEN includes both ends.
                 If IsNt(numerotransazione) And IsNt(DataInizio) = False Then
                     sql = sql & vbCrLf & " (DataReport between " & StringaData(CDate(DataInizio)) & " and " & StringaData(CDate(DataFine)) & " )"
+                Else
+                    sql = sql & vbCrLf & " (1 = 1)"
                 End If
             End If
         End If
