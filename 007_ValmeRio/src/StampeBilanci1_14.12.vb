@@ -15,8 +15,8 @@ Partial Module StampeBilanci1_14
                                      Optional ByVal DataFine As String = "")
 
         On Error Resume Next
-        ' This handler replaces the Resume Next above. Because the handler itself does Resume
-        ' Next, any failing statement is skipped and the method carries on with no message.
+        ' This handler replaces the Resume Next above. The handler shows the error and then does
+        ' Resume Next, so a failing statement is reported and the method carries on.
         On Error GoTo Err_Renamed
 
         NomeContabilità = "Partitadoppia"
@@ -80,6 +80,8 @@ Partial Module StampeBilanci1_14
                     ' only on this path, so it matters only when a date range is used.
                     sql = sql & vbCrLf & " (DataTransazione between " & StringaData(CDate(DataInizio)) _
                           & " and " & StringaData(CDate(DataFine)) & " )"
+                Else
+                    sql = sql & vbCrLf & " (1=1)"
                 End If
 
             End If
@@ -115,6 +117,7 @@ Partial Module StampeBilanci1_14
         Exit Sub
 
 Err_Renamed:
+        MsgBox(Err.Description)
         Resume Next
     End Sub
 
@@ -168,8 +171,8 @@ Err_Renamed:
         sql = sql & vbCrLf & " partitadoppia.idprogettorendiconto = " & C_Progetto
         If IsNt(NumeroFine) And Not IsNt(numerotransazione) Then
             sql = sql & vbCrLf & " AND "
-            ' Here the start number itself is excluded. For example, 120 lists from 121 onward.
-            sql = sql & vbCrLf & " partitadoppia.NumeroTransazione > " & numerotransazione
+            ' Here the start number itself is included. For example, 120 lists from 120 onward.
+            sql = sql & vbCrLf & " partitadoppia.NumeroTransazione > " & numerotransazione - 1
         Else
             If Not IsNt(NumeroFine) And Not IsNt(numerotransazione) Then
                 sql = sql & vbCrLf & " AND "
@@ -359,12 +362,12 @@ Err_Renamed:
         sql = sql & vbCrLf & " ,SpesoOther Decimal(18,2) NULL"
         sql = sql & vbCrLf & " ,PQuotaVal Decimal(9,2) NULL"
         sql = sql & vbCrLf & " ,QuotaVal Decimal(9,2) NULL"
-        ' SpesoVal, SpesoTerzi and the Q/PQ columns are Decimal(9,2), so anything above 9999999.99
+        ' The Q/PQ columns are Decimal(9,2), so anything above 9999999.99
         ' cannot be stored in them. The other amount columns are Decimal(18,2).
-        sql = sql & vbCrLf & " ,SpesoVal Decimal(9,2) NULL"
+        sql = sql & vbCrLf & " ,SpesoVal Decimal(18,2) NULL"
         sql = sql & vbCrLf & " ,PQuotaTerzi Decimal(9,2) NULL"
         sql = sql & vbCrLf & " ,QuotaTerzi Decimal(9,2) NULL"
-        sql = sql & vbCrLf & " ,SpesoTerzi Decimal(9,2) NULL"
+        sql = sql & vbCrLf & " ,SpesoTerzi Decimal(18,2) NULL"
         sql = sql & vbCrLf & " ,PQuotaong Decimal(9,2) NULL"
         ' QuotaOng is Decimal(18,2), while the other quota columns are Decimal(9,2).
         sql = sql & vbCrLf & " ,QuotaOng Decimal(18,2) NULL"
