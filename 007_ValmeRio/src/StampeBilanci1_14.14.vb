@@ -53,6 +53,7 @@ Partial Module StampeBilanci1_14
         sql = sql & vbCrLf & " ("
         sql = sql & vbCrLf & "Select QuotaVal FROM PROGETTI where id  "
         sql = sql & vbCrLf & "  = AnalisiProgettiEuro.IdProgetto)"
+        cn.Execute(sql)
 
         sql = "UPDATE AnalisiProgettiEuro SET"
         sql = sql & vbCrLf & " PQuotaTerzi= "
