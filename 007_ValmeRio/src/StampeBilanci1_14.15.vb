@@ -677,6 +677,7 @@ Partial Module StampeBilanci1_14
 
         cn.Execute("UPDATE TempAnalisiProgettiValuta" & ApriDbSede.NomePc & " SET CostiLocalStaff=0 Where CostiLocalStaff IS NULL")
         cn.Execute("UPDATE TempAnalisiProgettiValuta" & ApriDbSede.NomePc & " SET CostiAltriLoco=0 Where CostiAltriLoco IS NULL")
+        cn.Execute("UPDATE TempAnalisiProgettiValuta" & ApriDbSede.NomePc & " SET IntroitiOngLoco=0 Where IntroitiOngLoco IS NULL")
         cn.Execute("UPDATE TempAnalisiProgettiValuta" & ApriDbSede.NomePc & " SET PagFornitoriLoco=0 Where PagFornitoriLoco IS NULL")
 
 
