@@ -615,7 +615,7 @@ Partial Module StampeBilanci1_14
         sql = "UPDATE TempAnalisiProgettiValuta" & NomePc & " SET"
         sql = sql & vbCrLf & " RimbRicevutiD= "
         sql = sql & vbCrLf & " ("
-        sql = sql & vbCrLf & " select sum(DareRendiconto) as pagatoloco"
+        sql = sql & vbCrLf & " select sum(AvereRendiconto) as pagatoloco"
         sql = sql & vbCrLf & "  from " & NomeContabilità & " AS P"
         sql = sql & vbCrLf & "  where "
         sql = sql & vbCrLf & "  (idProgettoRendiconto    = TempAnalisiProgettiValuta" & NomePc & ".IdProgetto)"
@@ -1129,6 +1129,7 @@ Partial Module StampeBilanci1_14
         cn.Execute("UPDATE TempAnalisiProgettiValuta" & NomePc & " SET ExpLoco=0 Where ExpLoco IS NULL")
         cn.Execute("UPDATE TempAnalisiProgettiValuta" & NomePc & " SET CostiLocalStaff=0 Where CostiLocalStaff IS NULL")
         cn.Execute("UPDATE TempAnalisiProgettiValuta" & NomePc & " SET CostiAltriLoco=0 Where CostiAltriLoco IS NULL")
+        cn.Execute("UPDATE TempAnalisiProgettiValuta" & NomePc & " SET IntroitiOngLoco=0 Where IntroitiOngLoco IS NULL")
 
         cn.Execute("UPDATE TempAnalisiProgettiValuta" & NomePc & " SET PagFornitoriLoco=0 Where PagFornitoriLoco IS NULL")
         cn.Execute("UPDATE TempAnalisiProgettiValuta" & NomePc & " SET PagDebitiLoco=0 Where PagDebitiLoco IS NULL")
