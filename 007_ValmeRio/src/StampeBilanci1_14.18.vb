@@ -55,10 +55,10 @@ Partial Module StampeBilanci1_14
         sql = sql & vbCrLf + " WHERE    not (A.importoPrelievi =0)"
         sql = sql & vbCrLf + " )"
         On Error GoTo L0
-        EseguiSqlComm(sql)
+        cn.Execute(sql)
         Return
 L0:
-        Resume Next
+        Err.Raise(Err.Number, Err.Source, Err.Description)
     End Sub
 
 End Module
