@@ -22,7 +22,7 @@ Partial Module StampeBilanci1_14
         sql = sql & vbCrLf & "  [idAutonumber] int NOT NULL identity(1,1)"
         sql = sql & vbCrLf & " , [idProgetto] int  NULL "
         For i = 0 To NumeroMesi
-            sql = sql & vbCrLf & " , [Speso" & (i + 1) & "] int  NULL "
+            sql = sql & vbCrLf & " , [Speso" & (i + 1) & "] money  NULL "
         Next
         sql = sql & vbCrLf & " )"
 
