@@ -20,8 +20,7 @@ Partial Module StampeBilanci1_14
         ' last day of February. The balance range ends here because BETWEEN includes both ends,
         ' and the balance row must not count the first day of the period twice.
         DataInizioPRima = DateSerial(Year(DataInizio), Month(DataInizio), Day(DataInizio) - 1)
-        ' From here on, L0 only resumes at the next statement. A failed step is therefore skipped
-        ' without any message.
+        ' From here on, L0 shows the error message and then resumes at the next statement.
         On Error GoTo L0
         ' The UNION below pairs columns by position, not by name. Any column added, removed or
         ' reordered here must be changed the same way in the balance SELECT.
@@ -208,9 +207,10 @@ Partial Module StampeBilanci1_14
         End If
         On Error GoTo L0
 
-        ModuliUniversali.EseguiSqlComm(sql)
+        cn.Execute(sql)
         Exit Sub
 L0:
+        MsgBox(Err.Description)
         Resume Next
     End Sub
 
@@ -271,7 +271,7 @@ L0:
         cn.Execute(sql)
         Exit Sub
 L0:
-        ' Unlike CaricaMastriRep, errors here are shown to the user, and execution then continues
+        ' As in CaricaMastriRep, errors here are shown to the user, and execution then continues
         ' with the next statement.
         MsgBox(Err.Description)
         Resume Next
@@ -298,7 +298,11 @@ L0:
 
         Ssql &= vbCrLf & "   P.IdProgetto, "
         Ssql &= vbCrLf & "   P.IDContatto, "
-        Ssql &= vbCrLf & "   P.IdValuta,"
+        If RaggruppaValuta Then
+            Ssql &= vbCrLf & "   P.IdValuta,"
+        Else
+            Ssql &= vbCrLf & "  1001 as IdValuta,"
+        End If
         If Not IsNothing.IsNt(C_Sede) Then
             Ssql &= vbCrLf & "   P.idsedecompetenza,"
         Else
