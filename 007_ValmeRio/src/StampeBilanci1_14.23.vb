@@ -22,7 +22,11 @@ Partial Module StampeBilanci1_14
         Ssql = Ssql & StringaData(DataFine) & " As Datafine,"
         Ssql = Ssql & vbCrLf & "  P.IdProgetto, "
         Ssql = Ssql & vbCrLf & "  P.IDContatto, "
-        Ssql = Ssql & vbCrLf & "  P.IdValuta,"
+        If RaggruppaValuta = True Then
+            Ssql = Ssql & vbCrLf & "  P.IdValuta,"
+        Else
+            Ssql = Ssql & vbCrLf & "  1001 as IdValuta,"
+        End If
         ' Whenever a filter is set, its P column is selected here and also added to GROUP BY
         ' below. When the filter is empty, a constant 0 is selected instead, so the column keeps
         ' its position in the UNION.
@@ -248,6 +252,11 @@ Partial Module StampeBilanci1_14
         Ssql = Ssql & vbCrLf & " and ("
         Ssql = Ssql & vbCrLf & " b.idconto = " & Id_contoApertura()
         Ssql = Ssql & vbCrLf & ")))  "
+
+        If IsNothing.IsNt(MastroInizio) = False And IsNothing.IsNt(MastroFine) = False Then
+            Ssql = Ssql & vbCrLf & " And "
+            Ssql = Ssql & vbCrLf & " gruppicoge.budgetitem between '" & Replace(MastroInizio, "'", "''") & "' And '" & Replace(MastroFine, "'", "''") & "' "
+        End If
 
         Ssql = Ssql & vbCrLf & " GROUP BY "
         Ssql = Ssql & vbCrLf & " gruppicoge.idgruppo,"
