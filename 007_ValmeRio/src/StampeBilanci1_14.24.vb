@@ -85,7 +85,7 @@ Partial Module StampeBilanci1_14
         sql = sql & vbNewLine & " FROM "
 
         sql = sql & vbNewLine & " gruppicoge "
-        sql = sql & vbNewLine & " INNER JOIN " & NomeContabilità
+        sql = sql & vbNewLine & " INNER JOIN " & NomeContabilità & " AS P "
 
         sql = sql & vbNewLine & " ON gruppicoge.IDGruppo =  P.idgruppo "
         sql = sql & vbNewLine & " left JOIN contatti"
