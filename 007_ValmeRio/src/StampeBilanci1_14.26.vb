@@ -73,7 +73,7 @@ Partial Module StampeBilanci1_14
         End If
         sql &= vbCrLf & " FROM "
         sql &= vbCrLf & " gruppicoge "
-        sql &= vbCrLf & " INNER JOIN " & NomeContabilità
+        sql &= vbCrLf & " INNER JOIN " & NomeContabilità & " AS P "
         sql &= vbCrLf & " ON gruppicoge.IDGruppo =  P.idgruppo "
         sql &= vbCrLf & " left JOIN contatti"
         sql &= vbCrLf & " ON contatti.IDcontatto =  P.idcontatto "
@@ -334,22 +334,22 @@ Etic_Err:
 
         If Not IsNt(Id_Progetto) Then
             sql &= vbCrLf & " AND "
-            sql &= vbCrLf & " ( P.Idprogettorendiconto = "
+            sql &= vbCrLf & " ( PartitaDoppia.Idprogettorendiconto = "
             sql &= vbCrLf & Id_Progetto
             sql &= vbCrLf & ") "
         End If
 
 
         If Not IsNt(Id_sede) And Escluso Then
-            Ssql &= vbCrLf & " and ("
-            Ssql &= vbCrLf & " (P.idsedecompetenza= " & Id_sede & " and not p.idsedeamm = 1)"
-            Ssql &= vbCrLf & "  Or  ( P.idsedeamm= " & Id_sede & ")"
-            Ssql &= vbCrLf & "   )"
+            sql &= vbCrLf & " and ("
+            sql &= vbCrLf & " (PartitaDoppia.idsedecompetenza= " & Id_sede & " and not PartitaDoppia.idsedeamm = 1)"
+            sql &= vbCrLf & "  Or  ( PartitaDoppia.idsedeamm= " & Id_sede & ")"
+            sql &= vbCrLf & "   )"
         Else
             If Not IsNt(Id_sede) Then
-                Ssql &= vbCrLf & " AND"
+                sql &= vbCrLf & " AND"
 
-                Ssql &= vbCrLf & " (P.IdSedeCompetenza = " & Id_sede & " OR  P.idsedeamm= " & Id_sede & "   )"
+                sql &= vbCrLf & " (PartitaDoppia.IdSedeCompetenza = " & Id_sede & " OR  PartitaDoppia.idsedeamm= " & Id_sede & "   )"
 
             End If
 
@@ -358,7 +358,7 @@ Etic_Err:
         If Not IsNt(Id_SedeAmm) Then
             sql &= vbCrLf & " AND"
 
-            sql &= vbCrLf & " ( P.IdSedeamm = "
+            sql &= vbCrLf & " ( PartitaDoppia.IdSedeamm = "
 
             sql &= vbCrLf & Id_SedeAmm
 
@@ -368,7 +368,7 @@ Etic_Err:
 
         If Not IsNt(Id_Valuta) Then
             sql &= vbCrLf & " AND"
-            sql &= vbCrLf & " ( P.IdValuta = "
+            sql &= vbCrLf & " ( PartitaDoppia.IdValuta = "
             sql &= vbCrLf & Id_Valuta
             sql &= vbCrLf & ")"
         End If
