@@ -6,8 +6,8 @@ Partial Module StampeBilanci1_14
         Dim UnIdProgetto As Double
         Dim ValutaProgetto As Double
         Dim QValutaProgetto As Double
-        ' An error here, such as the table already existing, is ignored, and nothing clears the
-        ' table, so rows from earlier runs stay.
+        ' An error here, such as the table already existing, is ignored, and the table is then
+        ' emptied, so rows from earlier runs do not stay.
         On Error Resume Next
         '**************CREA Db Report
         sql = "CREATE TABLE AControllaBudget ("
@@ -15,9 +15,15 @@ Partial Module StampeBilanci1_14
         sql = sql & vbCrLf & " TitoloBreve nvarchar(30) NULL"
         sql = sql & vbCrLf & " ) "
         cn.Execute(sql)
+        sql = "DELETE FROM AControllaBudget"
+        cn.Execute(sql)
         ' From here any error shows its message and resumes at the next statement, so one failing
         ' project does not stop the loop.
         On Error GoTo Trattato
+        sql = "UPDATE conti SET Revisions = 0 where  Revisions is null "
+        cn.Execute(sql)
+        sql = "UPDATE conti SET FirstBudget = 0 where  FirstBudget is null "
+        cn.Execute(sql)
         sql = "select id, titolobreve from progetti "
         sql = sql & vbCrLf & " where (progetti.chiuso = 0 or progetti.chiuso is null) and id > 10000001"
         sql = sql & vbCrLf & "order by titolobreve,Id"
