@@ -93,12 +93,11 @@ Partial Module StampeBilanci1_14
         sql = sql & vbCrLf & " order by A.idareabil, a.cofin,titolobreve"
         rrcd1.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         MyXl.Application.Cells(3, 2).Value = "Progetti Movimentati nell'anno"
-        ' From here on any runtime error is ignored and execution continues with the next
-        ' statement. On an empty recordset, MoveFirst fails, EOF is already true and no rows are
-        ' written.
-        On Error Resume Next
+        ' A runtime error from here on shows its message and stops the method before the workbook
+        ' is saved. On an empty recordset EOF is already true and no rows are written.
+        On Error GoTo ErroreTrovato
         With rrcd1
-            .MoveFirst()
+            If Not .EOF Then .MoveFirst()
             Rg = daprendere
             Do While Not .EOF
                 Colonna = 1
@@ -250,70 +249,70 @@ SaltaOltre:
         Colonna += 1
         MyXl.Application.Cells(Rg, Colonna).Value = ""
         Colonna += 1
-        MyXl.Application.Cells(Rg, Colonna).Value = "=SOMMA(E5:E" & RigaTot & ")"
+        MyXl.Application.Cells(Rg, Colonna).Value = "=SUM(E5:E" & RigaTot & ")"
         Colonna += 1
         ' Percentage columns in the totals row average the per-project shares instead of summing
         ' them.
         MyXl.Application.Cells(Rg, Colonna).Value = "=AVERAGE(F5:F" & RigaTot & ")"
         Colonna += 1
-        MyXl.Application.Cells(Rg, Colonna).Value = "=SOMMA(G5:G" & RigaTot & ")"
+        MyXl.Application.Cells(Rg, Colonna).Value = "=SUM(G5:G" & RigaTot & ")"
         Colonna += 1
         MyXl.Application.Cells(Rg, Colonna).Value = "=AVERAGE(H5:H" & RigaTot & ")"
         MyXl.Application.Cells(Rg, Colonna).Select()
         Colonna += 1
-        MyXl.Application.Cells(Rg, Colonna).Value = "=SOMMA(I5:I" & RigaTot & ")"
+        MyXl.Application.Cells(Rg, Colonna).Value = "=SUM(I5:I" & RigaTot & ")"
         Colonna += 1
         MyXl.Application.Cells(Rg, Colonna).Value = "=AVERAGE(J5:J" & RigaTot & ")"
         Colonna += 1
-        MyXl.Application.Cells(Rg, Colonna).Value = "=SOMMA(K5:K" & RigaTot & ")"
+        MyXl.Application.Cells(Rg, Colonna).Value = "=SUM(K5:K" & RigaTot & ")"
         MyXl.Application.Cells(Rg, Colonna).Select()
         Colonna += 1
         MyXl.Application.Cells(Rg, Colonna).Value = "=AVERAGE(L5:L" & RigaTot & ")"
         MyXl.Application.Cells(Rg, Colonna).Select()
         Colonna += 1
-        MyXl.Application.Cells(Rg, Colonna).Value = "=SOMMA(M5:M" & RigaTot & ")"
+        MyXl.Application.Cells(Rg, Colonna).Value = "=SUM(M5:M" & RigaTot & ")"
         MyXl.Application.Cells(Rg, Colonna).Select()
         Colonna += 1
         MyXl.Application.Cells(Rg, Colonna).Value = "=AVERAGE(N5:N" & RigaTot & ")"
         MyXl.Application.Cells(Rg, Colonna).Select()
         Colonna += 1
-        MyXl.Application.Cells(Rg, Colonna).Value = "=SOMMA(O5:O" & RigaTot & ")"
+        MyXl.Application.Cells(Rg, Colonna).Value = "=SUM(O5:O" & RigaTot & ")"
         MyXl.Application.Cells(Rg, Colonna).Select()
         Colonna += 1
         MyXl.Application.Cells(Rg, Colonna).Value = "=AVERAGE(P5:P" & RigaTot & ")"
         MyXl.Application.Cells(Rg, Colonna).Select()
         Colonna += 1
-        MyXl.Application.Cells(Rg, Colonna).Value = "=SOMMA(Q5:Q" & RigaTot & ")"
+        MyXl.Application.Cells(Rg, Colonna).Value = "=SUM(Q5:Q" & RigaTot & ")"
         MyXl.Application.Cells(Rg, Colonna).Select()
         Colonna += 1
         MyXl.Application.Cells(Rg, Colonna).Value = "=AVERAGE(R5:R" & RigaTot & ")"
         MyXl.Application.Cells(Rg, Colonna).Select()
         Colonna += 1
-        MyXl.Application.Cells(Rg, Colonna).Value = "=SOMMA(S5:S" & RigaTot & ")"
+        MyXl.Application.Cells(Rg, Colonna).Value = "=SUM(S5:S" & RigaTot & ")"
         MyXl.Application.Cells(Rg, Colonna).Select()
         Colonna += 1
         MyXl.Application.Cells(Rg, Colonna).Value = "=AVERAGE(T5:T" & RigaTot & ")"
         MyXl.Application.Cells(Rg, Colonna).Select()
         Colonna += 1
-        MyXl.Application.Cells(Rg, Colonna).Value = "=SOMMA(U5:U" & RigaTot & ")"
+        MyXl.Application.Cells(Rg, Colonna).Value = "=SUM(U5:U" & RigaTot & ")"
         MyXl.Application.Cells(Rg, Colonna).Select()
         Colonna += 1
         MyXl.Application.Cells(Rg, Colonna).Value = "=AVERAGE(V5:V" & RigaTot & ")"
         MyXl.Application.Cells(Rg, Colonna).Select()
         Colonna += 1
-        MyXl.Application.Cells(Rg, Colonna).Value = "=SOMMA(W5:W" & RigaTot & ")"
+        MyXl.Application.Cells(Rg, Colonna).Value = "=SUM(W5:W" & RigaTot & ")"
         MyXl.Application.Cells(Rg, Colonna).Select()
         Colonna += 1
         MyXl.Application.Cells(Rg, Colonna).Value = "=AVERAGE(X5:X" & RigaTot & ")"
         MyXl.Application.Cells(Rg, Colonna).Select()
         Colonna += 1
-        MyXl.Application.Cells(Rg, Colonna).Value = "=SOMMA(Y5:Y" & RigaTot & ")"
+        MyXl.Application.Cells(Rg, Colonna).Value = "=SUM(Y5:Y" & RigaTot & ")"
         MyXl.Application.Cells(Rg, Colonna).Select()
         Colonna += 1
         MyXl.Application.Cells(Rg, Colonna).Value = "=AVERAGE(Z5:Z" & RigaTot & ")"
         MyXl.Application.Cells(Rg, Colonna).Select()
         Colonna += 1
-        MyXl.Application.Cells(Rg, Colonna).Value = "=SOMMA(AA5:AA" & RigaTot & ")"
+        MyXl.Application.Cells(Rg, Colonna).Value = "=SUM(AA5:AA" & RigaTot & ")"
         MyXl.Application.Cells(Rg, Colonna).Select()
         Colonna += 1
         MyXl.Application.Cells(Rg, Colonna).Value = "=AVERAGE(AB5:AB" & RigaTot & ")"
@@ -419,7 +418,7 @@ SaltaOltre:
         Call SalvaXls("AnalisiProgetti")
         Exit Sub
 ErroreTrovato:
-        Resume Next
+        MsgBox(Err.Description)
 
     End Sub
 
