@@ -117,6 +117,7 @@ Partial Module StampeBilanci1_14
         sql += vbCrLf & " gruppicoge.Sottogruppi, "
         sql += vbCrLf & " gruppicoge.Dettagli"
         sql += vbCrLf & ", gruppicoge.idgruppo "
+        EseguiSqlComm(sql)
 
     End Sub
 
