@@ -289,9 +289,9 @@ Partial Module StampeBilanci1_14
         sql = sql & vbCrLf & " where TmpChiusura" & NomePc & ".idareabil = 4"
         EseguiSqlComm(sql)
 
-        ' This runs after the year branch in every case, so the DataIn to DataFin value written
-        ' here replaces the FondoIncrementiAP set above. FondoDecrementiAP below is replaced the
-        ' same way.
+        ' This runs only when Anno is the year of F_DataEsercizio, so the previous-year values
+        ' set in the other branch are kept. FondoDecrementiAP below is handled the same way.
+        If Anno = Year(F_DataEsercizio) Then
         sql = "UPDATE TmpChiusura" & NomePc & " SET "
         sql = sql & vbCrLf & " FondoIncrementiAP="
 
@@ -339,6 +339,7 @@ Partial Module StampeBilanci1_14
         sql = sql & vbCrLf & ")))  "
         sql = sql & vbCrLf & ") "
         EseguiSqlComm(sql)
+        End If
 
 
         sql = "UPDATE TmpChiusura" & NomePc & " SET "
