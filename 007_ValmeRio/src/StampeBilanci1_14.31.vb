@@ -119,6 +119,8 @@ Partial Module StampeBilanci1_14
         sql = sql & vbNewLine & "  )"
         sql = sql & vbNewLine & ") "
         Call EseguiSqlComm(sql)
+        cn.Execute("UPDATE TmpChiusura" & NomePc & " SET CreditoVariazioni=0 where CreditoVariazioni is null ")
+        cn.Execute("UPDATE TmpChiusura" & NomePc & " SET CreditoRicevuti=0 where CreditoRicevuti is null ")
 
         Exit Sub
 
