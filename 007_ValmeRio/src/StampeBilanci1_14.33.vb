@@ -355,8 +355,8 @@ L0:     MsgBox(Err.Description)
         Ssql = " FROM "
         Ssql = Ssql & vbCrLf & " " & NomeContabilità & " AS P"
         Ssql = Ssql & vbCrLf & " inner join contatti on contatti.idcontatto =  P.idcontatto"
-        ' Requiring idcontatto above 10000001 already implies the test for above 0.
-        Ssql = Ssql & vbCrLf & " where  P.idcontatto >0 and contatti.idstato > 1 and  P.idcontatto >10000001"
+        ' The project threshold on idprogettorendiconto matches the one in StringaLocoExpSalEuro.
+        Ssql = Ssql & vbCrLf & " where  P.idcontatto >0 and contatti.idstato > 1 and  idprogettorendiconto >10000001"
         Ssql = Ssql & vbCrLf & " and  (  EXISTS ("
         Ssql = Ssql & vbCrLf & "     SELECT  c.idconto FROM  " & NomeContabilità & " AS C "
         Ssql = Ssql & vbCrLf & "     INNER JOIN conti ON c.IDConto = conti.IdConto"
