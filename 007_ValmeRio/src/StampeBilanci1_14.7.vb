@@ -46,7 +46,12 @@ Partial Module StampeBilanci1_14
         sql = sql & vbCrLf & " idconto = " & Funzioni_leggi_conto_fornitori.Id_contoChiusuraE
         sql = sql & vbCrLf & " )  "
 
+        Err().Clear()
         rrcd10.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+        If Err().Number <> 0 Then
+            MsgBox(Err().Description)
+            GoTo Uscita_da_CaricaDare
+        End If
 
         If rrcd10.EOF Then
             Call Close_rrcd() : GoTo Fine_Carica_AnnoPrecedente
@@ -109,7 +114,8 @@ Partial Module StampeBilanci1_14
 
 
             ' From here an error shows its message and carries on with the next statement, so one
-            ' bad row does not stop the loop. Earlier errors are ignored silently.
+            ' bad row does not stop the loop. Earlier errors are ignored silently, except a failure
+            ' to open the grouped query, which is shown before leaving.
             On Error GoTo Errore_Carica_AnnoPrecedente
             If IsNt(rrcd10.Fields("dare").Value) = False Then
                 rrcd3.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
