@@ -14,13 +14,14 @@ Partial Module StampeBilanci1_14
     Public Sub PreparaQueryBilancioCee()
 
         ' The drop fails when the view does not exist yet. Execution then moves on, so the create
-        ' still runs, but a failed create is silently ignored too.
+        ' still runs, and a failed create is raised to the caller.
         On Error Resume Next
 
 
         ' The drop must come first because creating a view that already exists fails.
         sql = "drop view IntestazioneFattura"
         EseguiSqlComm(sql)
+        On Error GoTo 0
         sql = " CREATE VIEW [IntestazioneFattura] AS "
         ' TOP 100 PERCENT is what lets SQL Server accept an ORDER BY inside a view.
         sql = sql & vbCrLf & " SELECT TOP 100 PERCENT"
@@ -29,10 +30,12 @@ Partial Module StampeBilanci1_14
         sql = sql & vbCrLf & " DatiAzienda INNER JOIN"
         ' The inner join leaves out company rows whose IdStato has no match in stati.
         sql = sql & vbCrLf & " stati ON DatiAzienda.IdStato = stati.IdStato"
-        EseguiSqlComm(sql)
+        cn.Execute(sql)
 
+        On Error Resume Next
         sql = "drop view QueryBilancioCee"
         EseguiSqlComm(sql)
+        On Error GoTo 0
         'parte uguale a quella normale: qbilancioCoge
 
         sql = " CREATE VIEW [QueryBilancioCee] AS ("
@@ -91,7 +94,7 @@ Partial Module StampeBilanci1_14
         sql = sql & vbCrLf & " gruppicoge.Dettagli, "
         sql = sql & vbCrLf & " progetti.titolobreve, "
         sql = sql & vbCrLf & " Sum(TmpBilancio.Saldo) DESC)"
-        EseguiSqlComm(sql)
+        cn.Execute(sql)
 
 
     End Sub
