@@ -91,6 +91,7 @@ Module StringheSedi
         Dim rs As Recordset
         ComponiStringaPSede = ""
         If Not F_Coordinamento(Id_sede) Then Exit Function
+        ApriDbSede.Stringa = "Select "
         ApriDbSede.Stringa = ApriDbSede.Stringa & "  E.IdSede"
         ApriDbSede.Stringa = ApriDbSede.Stringa & "  FROM "
         ApriDbSede.Stringa = ApriDbSede.Stringa & "  areegeografiche AS E "
@@ -672,12 +673,12 @@ Module StringheSedi
                     ' An id is appended only when InStr does not find it in the text built so far.
                     ' This stops an office that comes back once per dependency from being listed
                     ' again.
-                    If IsNothing.IsNt(InStr(1, ApriDbSede.Stringa, rs.Fields("idsede").Value)) Then
+                    If IsNothing.IsNt(InStr(1, ApriDbSede.Stringa & " ", " = " & rs.Fields("idsede").Value & " ")) Then
                         ApriDbSede.Stringa = ApriDbSede.Stringa & " or idsede = " & rs.Fields("idsede").Value
                     End If
                 End If
                 If Not IsNothing.IsNt(rs.Fields("iddipendenza").Value) Then
-                    If IsNothing.IsNt(InStr(1, ApriDbSede.Stringa, rs.Fields("iddipendenza").Value)) Then
+                    If IsNothing.IsNt(InStr(1, ApriDbSede.Stringa & " ", " = " & rs.Fields("iddipendenza").Value & " ")) Then
                         ApriDbSede.Stringa = ApriDbSede.Stringa & " or idsede = " & rs.Fields("iddipendenza").Value
                     End If
                 End If
@@ -752,13 +753,13 @@ Module StringheSedi
                 If Not IsNothing.IsNt(rs.Fields("idsede").Value) Then
                     ' Both columns are written for the same id. A later duplicate id is therefore
                     ' found by the same InStr test and neither column is repeated.
-                    If IsNothing.IsNt(InStr(1, ApriDbSede.Stringa, rs.Fields("idsede").Value)) Then
+                    If IsNothing.IsNt(InStr(1, ApriDbSede.Stringa & " ", " = " & rs.Fields("idsede").Value & " ")) Then
                         ApriDbSede.Stringa = ApriDbSede.Stringa & " or partitadoppia.idsedecompetenza = " & rs.Fields("idsede").Value
                         ApriDbSede.Stringa = ApriDbSede.Stringa & " or partitadoppia.idsedeamm = " & rs.Fields("idsede").Value
                     End If
                 End If
                 If Not IsNothing.IsNt(rs.Fields("iddipendenza").Value) Then
-                    If IsNothing.IsNt(InStr(1, ApriDbSede.Stringa, rs.Fields("iddipendenza").Value)) Then
+                    If IsNothing.IsNt(InStr(1, ApriDbSede.Stringa & " ", " = " & rs.Fields("iddipendenza").Value & " ")) Then
                         ApriDbSede.Stringa = ApriDbSede.Stringa & " or partitadoppia.idsedecompetenza = " & rs.Fields("iddipendenza").Value
                         ApriDbSede.Stringa = ApriDbSede.Stringa & " or partitadoppia.idsedeamm = " & rs.Fields("iddipendenza").Value
                     End If
@@ -992,6 +993,7 @@ Errore:
         k = k & " LEFT OUTER JOIN"
         k = k & " ElencoSediDipendenze ON elencosedi.IdSede = ElencoSediDipendenze.IdSede"
         k = k & " where"
+        k = k & " AreeGeografiche.Idsedeprincipale =" & Id_sede
         k = k & " ORDER BY AreeGeografiche.Descrizione, AreeGeografiche.IdSede"
         ApriDbSede.Stringa = k
     End Function
