@@ -25,7 +25,7 @@ Partial Friend Class StrutturaBustaPaga
         With rrcd1
             sql = "select * from BustePagaStd2024 where id =" & C_Riga
             .Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
-            On Error Resume Next
+            On Error GoTo ErroreSalvataggio
             ' When no row has Id C_Riga a new row is added; otherwise the row picked by
             ' double-click is overwritten.
             If .EOF Then
@@ -58,9 +58,18 @@ Partial Friend Class StrutturaBustaPaga
             End If
             .Update()
             .Close()
+            On Error Resume Next
         End With
         ' Reloads the grid so the saved rule shows up.
         Ridimensiona()
+        Exit Sub
+ErroreSalvataggio:
+        Dim MsgErrore As String = Err.Description
+        On Error Resume Next
+        rrcd1.CancelUpdate()
+        rrcd1.Close()
+        On Error GoTo 0
+        Throw New ApplicationException(MsgErrore)
     End Sub
 
     Private Sub DcCombo0_SelectionChangeCommitted(ByVal sender As Object, ByVal e As EventArgs) Handles DcCombo0.SelectionChangeCommitted
@@ -129,10 +138,14 @@ Partial Friend Class StrutturaBustaPaga
             If C_Stato > 1 Then
                 C_Tipoanagrafica = 7
             End If
-            Salvataggio()
-            ' Contract type and country are kept, so several rules can be entered one after
-            ' another.
-            Azzera()
+            Try
+                Salvataggio()
+                ' Contract type and country are kept, so several rules can be entered one after
+                ' another.
+                Azzera()
+            Catch ex As Exception
+                MsgBox(ex.Message)
+            End Try
 
         End If
     End Sub
@@ -192,9 +205,14 @@ Partial Friend Class StrutturaBustaPaga
             sql = sql & vbCrLf & ", DescStato "
             sql = sql & vbCrLf & " order by descstato"
             CaricaCB(.DcStati, sql, "descstato", "idStato")
-            ' The form always starts on country 1, even when the country list was limited to
-            ' Id_StatoGlobale.
-            C_Stato = 1
+            ' The form starts on Id_StatoGlobale when the country list was limited to it,
+            ' otherwise on country 1.
+            If Id_StatoGlobale > 1 Then
+                C_Stato = Id_StatoGlobale
+                C_Tipoanagrafica = 7
+            Else
+                C_Stato = 1
+            End If
             .DcStati.Text = CaricaValore("Stati", "DescStato", "idStato", C_Stato)
             Azzera()
         End With
