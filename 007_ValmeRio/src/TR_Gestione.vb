@@ -8,7 +8,7 @@ Module Tr_Gestione
 
     Function TR_TipoRiga(ByVal Stringa As String) As String
         On Error Resume Next
-        If IsNt(Stringa) Then TR_TipoRiga = "Error"
+        If IsNt(Stringa) Then Return "Error"
         TR_TipoRiga = Mid(Stringa, 2, 2)
 
         ' The list type is remembered from the header row and later decides how wide the
@@ -56,7 +56,7 @@ Module Tr_Gestione
     End Function
     Function TR_NumeroProgr(ByVal Stringa As String) As String
         On Error Resume Next
-        If IsNt(Stringa) Then TR_NumeroProgr = "Error"
+        If IsNt(Stringa) Then Return "Error"
         TR_NumeroProgr = Mid(Stringa, 4, 7)
         ' EC lists carry a 10-character number and other lists 7. A 64 row is always read as 7
         ' characters, whatever the list type.
@@ -88,7 +88,7 @@ Module Tr_Gestione
 
         'apertura lista con riga solo RH
         If Tipori = "EF" Then
-            If NRigaMem1 <> 0 Then
+            If Mem_rec <> 0 Then
                 SalvaRecordRH()
                 AzzeraRH()
             End If
@@ -98,7 +98,7 @@ Module Tr_Gestione
         End If
         'apertura lista con riga solo EP
         If Tipori = "EP" Then
-            If NRigaMem1 <> 0 Then
+            If Mem_rec <> 0 Then
                 SalvaRecordRP()
                 AzzeraRH()
             End If
@@ -174,8 +174,8 @@ Module Tr_Gestione
         End If
 
         If Tipori = "63YYY" Then
-            If Mid(Stringa, 20, 6) <> "      " Then
-                RHDataOrdine = Mid(Stringa, 20, 2) & "/" & Mid(Stringa, 22, 2) & "/" & Mid(Stringa, 24, 4)
+            If Mid(Stringa, 17, 8) <> "        " Then
+                RHDataOrdine = Mid(Stringa, 17, 2) & "/" & Mid(Stringa, 19, 2) & "/" & Mid(Stringa, 21, 4)
                 RHCFiscOrdinante = Mid(Stringa, 25, 16)
                 RHDatiOrdinante = Mid(Stringa, 41, 40)
                 RHLocalitaOrdinante = Mid(Stringa, 81, 40)
@@ -206,7 +206,7 @@ Module Tr_Gestione
 
         If Tipori = "63ZZ3" Then
             RHBeneficiaro = Mid(Stringa, 17, 50)
-            RHWhyPag = Mid(Stringa, 17, 104)
+            RHWhyPag = Mid(Stringa, 67, 54)
         End If
 
         If Tipori = "63ID1" Then
