@@ -483,7 +483,7 @@ L0:
             End If
             .Close()
         End With
-        wCodStato = Trim(wCodStato)
+        wCodStato = Left(Trim(wCodStato), 2)
 
         Stringa = Space(25) & "<Ctry>" & TestoXml(wCodStato) & "</Ctry>"
         AggiungiTesto(Stringa)
@@ -721,6 +721,7 @@ L0:
 
         ' The remittance text takes the first of these that is present: invoice number with date,
         ' then notes, then invoice date alone.
+        wString = "<Ustrd>"
         If Not IsNothing.IsNt(rrcdPag!MaxNumFatt) Then
             wString = "<Ustrd>Pagamento fattura " & Trim(rrcdPag!MaxNumFatt) & " Data F." & rrcdPag!MaxDataFatt
         ElseIf Not IsNothing.IsNt(rrcdPag!Note) Then
@@ -1059,8 +1060,8 @@ L0:
 
                     Dim w_importo As Decimal
                     w_importo = rrcdPag!ImportoPagamentoVal
-                    C_val = Math.Round(w_importo, 2)
-                    wString = w_importo
+                    w_importo = Math.Round(w_importo, 2)
+                    wString = wString & w_importo
                     wString = Replace(wString, ",", ".")
                     Stringa = Space(25) & "<Amt> Importo Debito : " & wString & "</Amt>"
                     AggiungiTesto(Stringa)
