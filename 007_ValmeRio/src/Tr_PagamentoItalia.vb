@@ -28,7 +28,7 @@ Module Tr_PagamentoItalia
         ' exits, because CVS_XML reuses it.
         rrcd20.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
-        Stringa = "<?xml version=""1.0""encoding=""utf-8""?>"
+        Stringa = "<?xml version=""1.0"" encoding=""utf-8""?>"
         AggiungiTesto(Stringa)
         Stringa = "<CBIPaymentRequest"
         AggiungiTesto(Stringa)
@@ -45,7 +45,7 @@ Module Tr_PagamentoItalia
         Stringa = Space(15) & "<MsgId>" & C_val & "</MsgId>"
         AggiungiTesto(Stringa)
 
-        C_val = CStr(Now)
+        C_val = Now.ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture)
         Stringa = Space(15) & "<CreDtTm>" & C_val & "</CreDtTm>"
         AggiungiTesto(Stringa)
 
@@ -120,7 +120,7 @@ Module Tr_PagamentoItalia
         Stringa = Space(10) & "<PmtTpInf>"
         AggiungiTesto(Stringa)
 
-        Stringa = Space(15) & "<InstrPrty>NORM</InstrPrty"
+        Stringa = Space(15) & "<InstrPrty>NORM</InstrPrty>"
         AggiungiTesto(Stringa)
 
         Stringa = Space(15) & "<SvcLvl>"
@@ -141,7 +141,7 @@ Module Tr_PagamentoItalia
         Stringa = Space(15) & "<ReqdExctnDt>"
         AggiungiTesto(Stringa)
         'quì prima era la data del febraio  insert a rrcd0!DataPresentazione  prima di fare una insert controlla dbnull    errore 2019
-        Stringa = Space(20) & "<Dt>" & rrcdPag!DataPresentazione & "</Dt>"
+        Stringa = Space(20) & "<Dt>" & CDate(rrcdPag!DataPresentazione).ToString("yyyy-MM-dd", System.Globalization.CultureInfo.InvariantCulture) & "</Dt>"
         AggiungiTesto(Stringa)
         Stringa = Space(15) & "</ReqdExctnDt>"
         AggiungiTesto(Stringa)
@@ -258,8 +258,6 @@ Module Tr_PagamentoItalia
         Stringa = Space(15) & "</Id>"
         AggiungiTesto(Stringa)
 
-        Stringa = Space(10) & "</DbtrAcct>"
-        AggiungiTesto(Stringa)
         ' An advance account, where ContoAnticipi = 1, adds the account type code LOAN.
         If rrcdPag!ContoAnticipi = 1 Then
             Stringa = Space(15) & "<Tp>"
@@ -271,6 +269,8 @@ Module Tr_PagamentoItalia
             Stringa = Space(15) & "</Tp>"
             AggiungiTesto(Stringa)
         End If
+        Stringa = Space(10) & "</DbtrAcct>"
+        AggiungiTesto(Stringa)
 
 
         Stringa = Space(10) & "<DbtrAgt>"
@@ -431,7 +431,7 @@ L0:
         ImportoX = ImportoX & ImportoP
         ImportoX = Replace(ImportoX, ",", ".")
 
-        Stringa = Space(20) & "<InstdAmt Ccy=" & Chr(34) & ValutaP & Chr(34) & ">" & ImportoX & "</InstdAmt>  ???????"
+        Stringa = Space(20) & "<InstdAmt Ccy=" & Chr(34) & ValutaP & Chr(34) & ">" & ImportoX & "</InstdAmt>"
         AggiungiTesto(Stringa)
 
         Stringa = Space(15) & "</Amt>"
@@ -443,8 +443,6 @@ L0:
 
             Stringa = Space(15) & "<CdtrAgt>"
             AggiungiTesto(Stringa)
-            Stringa = Space(20) & "<CdtrAgt>"
-            AggiungiTesto(Stringa)
             Stringa = Space(25) & "<FinInstnId>"
             AggiungiTesto(Stringa)
 
@@ -453,16 +451,11 @@ L0:
 
             Stringa = Space(25) & "</FinInstnId>"
             AggiungiTesto(Stringa)
-            Stringa = Space(20) & "</CdtrAgt>"
-            AggiungiTesto(Stringa)
-            Stringa = Space(15) & "</<CdtrAgt>>"
+            Stringa = Space(15) & "</CdtrAgt>"
             AggiungiTesto(Stringa)
         Else
             If Not IsNt(rrcdPag!ABI) Then
                 Stringa = Space(15) & "<CdtrAgt>"
-                AggiungiTesto(Stringa)
-
-                Stringa = Space(20) & "<CdtrAgt>"
                 AggiungiTesto(Stringa)
 
                 Stringa = Space(25) & "<FinInstnId>"
@@ -473,16 +466,14 @@ L0:
 
                 Stringa = Space(25) & "</FinInstnId>"
                 AggiungiTesto(Stringa)
-                Stringa = Space(20) & "</CdtrAgt>"
-                AggiungiTesto(Stringa)
-                Stringa = Space(15) & "</<CdtrAgt>>"
+                Stringa = Space(15) & "</CdtrAgt>"
                 AggiungiTesto(Stringa)
             End If
         End If
         Stringa = Space(15) & "<Cdtr>"
         AggiungiTesto(Stringa)
 
-        Stringa = Space(20) & "<Nm>" & rrcdPag!Intestatario & "</Nm>"
+        Stringa = Space(20) & "<Nm>" & System.Security.SecurityElement.Escape(rrcdPag!Intestatario & "") & "</Nm>"
         AggiungiTesto(Stringa)
 
         Stringa = Space(20) & "<PstlAdr>"
@@ -672,6 +663,7 @@ L0:
 
         ' The remittance text uses, in this order: the invoice number with its date, the notes, or
         ' the invoice date alone.
+        C_val = "<Ustrd>"
         If Not IsNt(rrcdPag!MaxNumFatt) Then
             C_val = "<Ustrd>Pagamento fattura " & Trim(rrcdPag!MaxNumFatt) & " Data F." & rrcdPag!MaxDataFatt
         Else
@@ -805,7 +797,7 @@ L0:
         ImportoX = ImportoX & ImportoP
         ImportoX = Replace(ImportoX, ",", ".")
 
-        Stringa = Space(20) & "<InstdAmt Ccy=" & Chr(34) & ValutaP & Chr(34) & ">" & ImportoX & "</InstdAmt>  ???????"
+        Stringa = Space(20) & "<InstdAmt Ccy=" & Chr(34) & ValutaP & Chr(34) & ">" & ImportoX & "</InstdAmt>"
         AggiungiTesto(Stringa)
 
         Stringa = Space(15) & "</Amt>"
@@ -815,8 +807,6 @@ L0:
 
             Stringa = Space(15) & "<CdtrAgt>"
             AggiungiTesto(Stringa)
-            Stringa = Space(20) & "<CdtrAgt>"
-            AggiungiTesto(Stringa)
             Stringa = Space(25) & "<FinInstnId>"
             AggiungiTesto(Stringa)
 
@@ -825,17 +815,12 @@ L0:
 
             Stringa = Space(25) & "</FinInstnId>"
             AggiungiTesto(Stringa)
-            Stringa = Space(20) & "</CdtrAgt>"
-            AggiungiTesto(Stringa)
-            Stringa = Space(15) & "</<CdtrAgt>>"
+            Stringa = Space(15) & "</CdtrAgt>"
             AggiungiTesto(Stringa)
         Else
             If Not IsNt(rrcdPag!ABI) Then
 
                 Stringa = Space(15) & "<CdtrAgt>"
-                AggiungiTesto(Stringa)
-
-                Stringa = Space(20) & "<CdtrAgt>"
                 AggiungiTesto(Stringa)
 
                 Stringa = Space(25) & "<FinInstnId>"
@@ -846,9 +831,7 @@ L0:
 
                 Stringa = Space(25) & "</FinInstnId>"
                 AggiungiTesto(Stringa)
-                Stringa = Space(20) & "</CdtrAgt>"
-                AggiungiTesto(Stringa)
-                Stringa = Space(15) & "</<CdtrAgt>>"
+                Stringa = Space(15) & "</CdtrAgt>"
                 AggiungiTesto(Stringa)
             End If
 
@@ -856,7 +839,7 @@ L0:
         Stringa = Space(15) & "<Cdtr>"
         AggiungiTesto(Stringa)
 
-        Stringa = Space(20) & "<Nm>" & rrcdPag!Intestatario & "</Nm>"
+        Stringa = Space(20) & "<Nm>" & System.Security.SecurityElement.Escape(rrcdPag!Intestatario & "") & "</Nm>"
         AggiungiTesto(Stringa)
 
         Stringa = Space(20) & "<PstlAdr>"
@@ -1077,29 +1060,29 @@ L0:
 
             Dim Causale As String
 
-            If Not IsDBNull(rrcdPag!CausCVS) Then
-                Causale = Trim(rrcdPag!CausCVS)
+            If Not IsDBNull(rrcd20!CausCVS) Then
+                Causale = Trim(rrcd20!CausCVS)
                 Stringa = Space(30) & "<Inf> Causale Doganale : " & Causale & "</Inf>"
                 AggiungiTesto(Stringa)
             End If
             Dim DataDoc As String
-            If Not IsDBNull(rrcdPag!DataDocCVS) Then
+            If Not IsDBNull(rrcd20!DataDocCVS) Then
                 ' The date goes through CDate and is then turned back into a string, so it appears
                 ' in the short date format of the current culture.
-                DataDoc = CDate(rrcdPag!DataDocCVS)
+                DataDoc = CDate(rrcd20!DataDocCVS)
                 Stringa = Space(30) & "<Inf> Data Documento : " & DataDoc & "</Inf>"
                 AggiungiTesto(Stringa)
             End If
             Dim DataDog As String
-            If Not IsDBNull(rrcdPag!DataDogana) Then
-                DataDog = CDate(rrcdPag!DataDogana)
+            If Not IsDBNull(rrcd20!DataDogana) Then
+                DataDog = CDate(rrcd20!DataDogana)
                 Stringa = Space(30) & "<Inf> Data Documento Dogana : " & DataDog & "</Inf>"
                 AggiungiTesto(Stringa)
             End If
 
-            If Not IsDBNull(rrcdPag!TariffaDog) Then
+            If Not IsDBNull(rrcd20!TariffaDog) Then
                 Dim Tariffa As String
-                Tariffa = Trim(rrcdPag!TariffaDog)
+                Tariffa = Trim(rrcd20!TariffaDog)
                 ' The customs tariff is kept to 5 characters, and NumCVS, TipoResa and PaeseBen to
                 ' 35 characters.
                 Tariffa = Left(Tariffa, 5)
@@ -1107,33 +1090,33 @@ L0:
                 AggiungiTesto(Stringa)
             End If
 
-            If Not IsDBNull(rrcdPag!NumCVS) Then
+            If Not IsDBNull(rrcd20!NumCVS) Then
                 Dim NumeroCvs As String
-                NumeroCvs = Trim(rrcdPag!NumCVS)
+                NumeroCvs = Trim(rrcd20!NumCVS)
                 NumeroCvs = Left(NumeroCvs, 35)
                 Stringa = Space(30) & "<Inf> Numero CVS : " & NumeroCvs & "</Inf>"
                 AggiungiTesto(Stringa)
             End If
 
-            If Not IsDBNull(rrcdPag!BancaCVS) Then
+            If Not IsDBNull(rrcd20!BancaCVS) Then
                 Dim Banca As String
                 ' Only the first 5 characters of BancaCVS are used, with trailing spaces removed.
-                Banca = RTrim(Left(rrcdPag!BancaCVS, 5))
+                Banca = RTrim(Left(rrcd20!BancaCVS, 5))
                 Banca = Left(Banca, 35)
                 Stringa = Space(30) & "<Inf> Banca CVS : " & Banca & "</Inf>"
                 AggiungiTesto(Stringa)
             End If
 
-            If Not IsDBNull(rrcdPag!ImpScaricoCVS) Then
+            If Not IsDBNull(rrcd20!ImpScaricoCVS) Then
                 Dim ImportoScarico As Decimal
-                ImportoScarico = Trim(rrcdPag!ImpScaricoCVS)
+                ImportoScarico = Trim(rrcd20!ImpScaricoCVS)
                 Stringa = Space(30) & "<Inf> Importo scarico CVS : " & ImportoScarico & "</Inf>"
                 AggiungiTesto(Stringa)
             End If
 
-            If Not IsDBNull(rrcdPag!IndDechiarazione) Then
+            If Not IsDBNull(rrcd20!IndDechiarazione) Then
                 Dim Dichiarazione As String
-                Dichiarazione = Trim(rrcdPag!IndDechiarazione)
+                Dichiarazione = Trim(rrcd20!IndDechiarazione)
                 ' Like with no wildcard is an exact, case-sensitive match here, so only "S", "Y"
                 ' or "D" is written. Any other value, such as "s" or "N", is left out.
                 If Dichiarazione Like "S" Or Dichiarazione Like "Y" Or Dichiarazione Like "D" Then
@@ -1142,24 +1125,24 @@ L0:
                 End If
             End If
 
-            If Not IsDBNull(rrcdPag!Tiporesa) Then
+            If Not IsDBNull(rrcd20!Tiporesa) Then
                 Dim Resa As String
-                Resa = Trim(rrcdPag!Tiporesa)
+                Resa = Trim(rrcd20!Tiporesa)
                 Resa = Left(Resa, 35)
                 Stringa = Space(30) & "<Inf> Tipo resa : " & Resa & "</Inf>"
                 AggiungiTesto(Stringa)
             End If
 
-            If Not IsDBNull(rrcdPag!SpeseCif) Then
+            If Not IsDBNull(rrcd20!SpeseCif) Then
                 Dim Spese As Decimal
-                Spese = Trim(rrcdPag!SpeseCif)
+                Spese = Trim(rrcd20!SpeseCif)
                 Stringa = Space(30) & "<Inf> SPESE C.I.F. : " & Spese & "</Inf>"
                 AggiungiTesto(Stringa)
             End If
 
-            If Not IsDBNull(rrcdPag!PaeseBen) Then
+            If Not IsDBNull(rrcd20!PaeseBen) Then
                 Dim Paese As String
-                Paese = Trim(rrcdPag!PaeseBen)
+                Paese = Trim(rrcd20!PaeseBen)
                 Paese = Left(Paese, 35)
                 Stringa = Space(30) & "<Inf> Paese Beneficiario : " & Paese & "</Inf>"
                 AggiungiTesto(Stringa)
