@@ -206,19 +206,19 @@ errore:
             .AddNew()
             .Fields("AbiMittente").Value = RHAbiMittente
             .Fields("SiaRicevente").Value = RHSiaRicevente
-            If Not IsDBNull(RHDataDoc) Then
+            If RHDataDoc <> Date.MinValue Then
                 .Fields("DataDoc").Value = CStr(RHDataDoc)
             End If
-            If Not IsDBNull(RHDataContab61) Then
+            If RHDataContab61 <> Date.MinValue Then
                 .Fields("DataContab61").Value = CStr(RHDataContab61)
             End If
-            If Not IsDBNull(RHDataValuta) Then
+            If RHDataValuta <> Date.MinValue Then
                 .Fields("DataValuta").Value = CStr(RHDataValuta)
             End If
-            If Not IsDBNull(RHDataContab) Then
+            If RHDataContab <> Date.MinValue Then
                 .Fields("DataContab").Value = CStr(RHDataContab)
             End If
-            If Not IsDBNull(RHDataOrdine) Then
+            If RHDataOrdine <> Date.MinValue Then
                 .Fields("DataOrdine").Value = CStr(RHDataOrdine)
             End If
             .Fields("NomeDoc").Value = RHNomeDoc
@@ -286,19 +286,19 @@ errore:
             .AddNew()
             .Fields("AbiMittente").Value = RHAbiMittente
             .Fields("SiaRicevente").Value = RHSiaRicevente
-            If Not IsDBNull(RHDataDoc) Then
+            If RHDataDoc <> Date.MinValue Then
                 .Fields("DataDoc").Value = CStr(RHDataDoc)
             End If
-            If Not IsDBNull(RHDataContab61) Then
+            If RHDataContab61 <> Date.MinValue Then
                 .Fields("DataContab61").Value = CStr(RHDataContab61)
             End If
-            If Not IsDBNull(RHDataValuta) Then
+            If RHDataValuta <> Date.MinValue Then
                 .Fields("DataValuta").Value = CStr(RHDataValuta)
             End If
-            If Not IsDBNull(RHDataContab) Then
+            If RHDataContab <> Date.MinValue Then
                 .Fields("DataContab").Value = CStr(RHDataContab)
             End If
-            If Not IsDBNull(RHDataOrdine) Then
+            If RHDataOrdine <> Date.MinValue Then
                 .Fields("DataOrdine").Value = CStr(RHDataOrdine)
             End If
             .Fields("NomeDoc").Value = RHNomeDoc
