@@ -254,7 +254,7 @@ Partial Module TraduciPFormsCondDG_14
                 GestioneBudgetPrevisionaleCompleto.DataGrid2.Columns(34).HeaderText = "Spese     Anno"
                 GestioneBudgetPrevisionaleCompleto.DataGrid2.Columns(35).HeaderText = "Spese     Resto"
                 GestioneBudgetPrevisionaleCompleto.DataGrid2.Columns(36).HeaderText = "Budget    Next"
-                GestioneBudgetPrevisionaleCompleto.DataGrid2.Columns(37).HeaderText = "Spese     Per.Prec."
+                GestioneBudgetPrevisionaleCompleto.DataGrid2.Columns(37).HeaderText = "Spese     Next"
                 GestioneBudgetPrevisionaleCompleto.DataGrid2.Columns(38).HeaderText = "Donor    Next"
                 GestioneBudgetPrevisionaleCompleto.DataGrid2.Columns(39).HeaderText = "ONG    Next"
                 GestioneBudgetPrevisionaleCompleto.DataGrid2.Columns(4).HeaderText = "ONG     Per.Prec."
