@@ -24,7 +24,7 @@ Partial Module TraduciPFormsCondDG_14
                 InsValute.DataGrid2.Columns(1).HeaderText = "Country"
             Case "ES"
                 InsValute.DataGrid1.Columns(1).HeaderText = "Moneda"
-                InsValute.DataGrid2.Columns(1).HeaderText = "Pays"
+                InsValute.DataGrid2.Columns(1).HeaderText = "País"
             Case "PO"
                 InsValute.DataGrid1.Columns(1).HeaderText = "Moeda"
                 InsValute.DataGrid2.Columns(1).HeaderText = "Paìs"
