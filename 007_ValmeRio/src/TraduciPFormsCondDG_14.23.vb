@@ -131,47 +131,47 @@ Partial Module TraduciPFormsCondDG_14
 
             Case "PO"
 
-                ric_anagrafica.DataGrid1.Columns(1).HeaderText = "Nombre"
+                ric_anagrafica.DataGrid1.Columns(1).HeaderText = "Nome"
 
                 ric_anagrafica.DataGrid1.Columns(2).HeaderText = "BADGE"
 
-                ric_anagrafica.DataGrid1.Columns(3).HeaderText = "Dirección"
+                ric_anagrafica.DataGrid1.Columns(3).HeaderText = "Endereço"
 
-                ric_anagrafica.DataGrid1.Columns(4).HeaderText = "Ciudad"
+                ric_anagrafica.DataGrid1.Columns(4).HeaderText = "Cidade"
 
-                ric_anagrafica.DataGrid1.Columns(5).HeaderText = "Prueba"
+                ric_anagrafica.DataGrid1.Columns(5).HeaderText = "Prov."
 
                 ric_anagrafica.DataGrid1.Columns(6).HeaderText = "CÓDIGO POSTAL"
 
-                ric_anagrafica.DataGrid1.Columns(7).HeaderText = "Código de impuestos"
+                ric_anagrafica.DataGrid1.Columns(7).HeaderText = "Código fiscal"
 
-                ric_anagrafica.DataGrid1.Columns(8).HeaderText = "Numero VAT "
+                ric_anagrafica.DataGrid1.Columns(8).HeaderText = "Número de IVA"
 
-                ric_anagrafica.DataGrid1.Columns(9).HeaderText = "Nacido en"
+                ric_anagrafica.DataGrid1.Columns(9).HeaderText = "Nascido em"
 
                 ric_anagrafica.DataGrid1.Columns(10).HeaderText = "Prov."
 
-                ric_anagrafica.DataGrid1.Columns(11).HeaderText = "LA"
+                ric_anagrafica.DataGrid1.Columns(11).HeaderText = "Em"
 
                 ric_anagrafica.DataGrid1.Columns(12).HeaderText = "Estado"
 
-                ric_anagrafica.DataGrid1.Columns(13).HeaderText = "Sitio"
+                ric_anagrafica.DataGrid1.Columns(13).HeaderText = "Filial"
 
                 ric_anagrafica.DataGrid1.Columns(14).HeaderText = "Bloqueado"
 
                 ric_anagrafica.DataGrid1.Columns(15).HeaderText = "Sexo"
 
-                ric_anagrafica.DataGrid1.Columns(16).HeaderText = "Telefono de oficina"
+                ric_anagrafica.DataGrid1.Columns(16).HeaderText = "Telefone do escritório"
 
                 ric_anagrafica.DataGrid1.Columns(17).HeaderText = "Fax"
 
-                ric_anagrafica.DataGrid1.Columns(18).HeaderText = "Correo electrónico"
+                ric_anagrafica.DataGrid1.Columns(18).HeaderText = "E-mail"
 
                 ric_anagrafica.DataGrid1.Columns(19).HeaderText = "ABI"
 
                 ric_anagrafica.DataGrid1.Columns(20).HeaderText = "CAB"
 
-                ric_anagrafica.DataGrid1.Columns(21).HeaderText = "Cuenta bancaria"
+                ric_anagrafica.DataGrid1.Columns(21).HeaderText = "Conta bancária"
 
                 ric_anagrafica.DataGrid1.Columns(22).HeaderText = "CIN"
 
@@ -181,18 +181,18 @@ Partial Module TraduciPFormsCondDG_14
 
                 ric_anagrafica.DataGrid1.Columns(25).HeaderText = "Banco"
 
-                ric_anagrafica.DataGrid1.Columns(26).HeaderText = "Titular de la cuenta"
+                ric_anagrafica.DataGrid1.Columns(26).HeaderText = "Titular da conta"
 
                 ric_anagrafica.DataGrid1.Columns(27).HeaderText = "Mnemo"
 
-                ric_anagrafica.DataGrid1.Columns(28).HeaderText = "Tarjeta de identificación"
+                ric_anagrafica.DataGrid1.Columns(28).HeaderText = "Carteira de identidade"
 
-                ric_anagrafica.DataGrid1.Columns(29).HeaderText = "Identificación de NSSF"
+                ric_anagrafica.DataGrid1.Columns(29).HeaderText = "Identificação NSSF"
 
-                ric_anagrafica.DataGrid1.Columns(30).HeaderText = "DNI WHI"
+                ric_anagrafica.DataGrid1.Columns(30).HeaderText = "ID WHI"
 
 
-                ric_anagrafica.DataGrid1.Columns(31).HeaderText = "El personal del proyecto"
+                ric_anagrafica.DataGrid1.Columns(31).HeaderText = "Pessoal do projeto"
 
             Case "FR"
 
