@@ -33,7 +33,7 @@ Partial Module TraduciPFormsCondDG_14
                 MovimentiContoDR_14.DataGrid1.Columns.Item(22).HeaderText = "Reg Sede."
                 MovimentiContoDR_14.DataGrid1.Columns.Item(23).HeaderText = "Rama Principal"
                 MovimentiContoDR_14.DataGrid1.Columns.Item(24).HeaderText = "Rama"
-                MovimentiContoDR_14.DataGrid1.Columns.Item(8).HeaderText = "La moneda de crédito"
+                MovimentiContoDR_14.DataGrid1.Columns.Item(8).HeaderText = "Moneda Débito"
                 MovimentiContoDR_14.DataGrid1.Columns.Item(9).HeaderText = "Moneda Crédito"
                 MovimentiContoDR_14.DataGrid1.Columns.Item(10).HeaderText = "Débito"
 
