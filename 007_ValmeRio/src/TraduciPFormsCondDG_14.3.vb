@@ -13,7 +13,7 @@ Partial Module TraduciPFormsCondDG_14
         On Error Resume Next
 
         Dim j As String
-        j = "CambiUICInterrogaInterroga"
+        j = "CambiUICInterroga"
         ' Reading My.Forms.CambiUICInterroga creates the default instance when none exists. This
         ' check must therefore stay ahead of the first header line, or a screen that is not open
         ' could be built just to have its headers renamed.
@@ -98,27 +98,27 @@ Partial Module TraduciPFormsCondDG_14
                 My.Forms.CambiUn.DataGrid1.Columns.Item(1).HeaderText = "Iso Curr"
                 My.Forms.CambiUn.DataGrid1.Columns.Item(2).HeaderText = "From"
                 My.Forms.CambiUn.DataGrid1.Columns.Item(3).HeaderText = "Until"
-                My.Forms.CambiUn.DataGrid1.Columns.Item(5).HeaderText = "Exch.Rate"
+                My.Forms.CambiUn.DataGrid1.Columns.Item(4).HeaderText = "Exch.Rate"
             Case "ES"
                 My.Forms.CambiUn.DataGrid1.Columns.Item(1).HeaderText = "Iso Curr"
                 My.Forms.CambiUn.DataGrid1.Columns.Item(2).HeaderText = "Desde"
                 My.Forms.CambiUn.DataGrid1.Columns.Item(3).HeaderText = "Hasta"
-                My.Forms.CambiUn.DataGrid1.Columns.Item(5).HeaderText = "Tasa cambio"
+                My.Forms.CambiUn.DataGrid1.Columns.Item(4).HeaderText = "Tasa cambio"
             Case "PO"
                 My.Forms.CambiUn.DataGrid1.Columns.Item(1).HeaderText = "Iso Moeda"
                 My.Forms.CambiUn.DataGrid1.Columns.Item(2).HeaderText = "De"
                 My.Forms.CambiUn.DataGrid1.Columns.Item(3).HeaderText = "Até"
-                My.Forms.CambiUn.DataGrid1.Columns.Item(5).HeaderText = "Taxa câmbio"
+                My.Forms.CambiUn.DataGrid1.Columns.Item(4).HeaderText = "Taxa câmbio"
             Case "FR"
                 My.Forms.CambiUn.DataGrid1.Columns.Item(1).HeaderText = "Taux Iso"
                 My.Forms.CambiUn.DataGrid1.Columns.Item(2).HeaderText = "De"
                 My.Forms.CambiUn.DataGrid1.Columns.Item(3).HeaderText = "Jusqu"
-                My.Forms.CambiUn.DataGrid1.Columns.Item(5).HeaderText = "Taux de change"
+                My.Forms.CambiUn.DataGrid1.Columns.Item(4).HeaderText = "Taux de change"
             Case Else
                 My.Forms.CambiUn.DataGrid1.Columns.Item(1).HeaderText = "Iso Valuta"
                 My.Forms.CambiUn.DataGrid1.Columns.Item(2).HeaderText = "Da "
                 My.Forms.CambiUn.DataGrid1.Columns.Item(3).HeaderText = "Sino"
-                My.Forms.CambiUn.DataGrid1.Columns.Item(5).HeaderText = "Tasso Cambio"
+                My.Forms.CambiUn.DataGrid1.Columns.Item(4).HeaderText = "Tasso Cambio"
         End Select
     End Sub
     ''' <summary>
