@@ -60,7 +60,7 @@ Partial Module TraduciPFormsCondDG_14
 
             Case Else
 
-                CespitiCorrezione.DataGrid1.Columns(10).HeaderText = "Field"
+                CespitiCorrezione.DataGrid1.Columns(10).HeaderText = "Sede addebitata"
                 CespitiCorrezione.DataGrid1.Columns(3).HeaderText = "Sede"
                 CespitiCorrezione.DataGrid1.Columns(7).HeaderText = "Quota"
                 ' Only the Italian set puts the € sign in the column 8 header.
