@@ -12,8 +12,8 @@ Friend Class Traduzioni
     Dim C_Riga As Integer
     Private Sub DataGrid1_DoubleClick(ByVal eventSender As System.Object, ByVal EventArgs As System.EventArgs) Handles DataGrid1.DoubleClick
         If IsNt(DataGrid1.Rows.Count) Then Exit Sub
-        ' A cell holding DBNull cannot be assigned to a Text property. The error is skipped and
-        ' that box keeps its previous contents.
+        ' A cell holding DBNull is shown as an empty string, so no box keeps the previous row's
+        ' contents.
         On Error Resume Next
         ' The scroll and row position are saved here so that Ridimensiona can restore the view
         ' after the grid is reloaded.
@@ -23,11 +23,11 @@ Friend Class Traduzioni
             ' C_Riga holds the id of the picked row, and the save handlers use it in their update
             ' by id.
             C_Riga = .Cells("id").Value
-            IT.Text = .Cells("Italiano").Value
-            EN.Text = .Cells("Inglese").Value
-            FR.Text = .Cells("Francese").Value
-            ES.Text = .Cells("Spagnolo").Value
-            PO.Text = .Cells("Portoghese").Value
+            IT.Text = Convert.ToString(.Cells("Italiano").Value)
+            EN.Text = Convert.ToString(.Cells("Inglese").Value)
+            FR.Text = Convert.ToString(.Cells("Francese").Value)
+            ES.Text = Convert.ToString(.Cells("Spagnolo").Value)
+            PO.Text = Convert.ToString(.Cells("Portoghese").Value)
         End With
     End Sub
 
@@ -202,19 +202,21 @@ Friend Class Traduzioni
     End Sub
     Private Sub PO_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles PO.KeyPress
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
-        If IsNt(PO.Text) Then
-        Else
-            Stringa = PO.Text
-            If IsNt(C_Riga) Then
-                sql = "update dizionario set Portoghese = '" & Replace(Stringa, "'", "''") & "' where italiano = '" & Replace(IT.Text, "'", "''") & "'"
-                EseguiSqlComm(sql)
+        If KeyAscii = 13 Then
+            If IsNt(PO.Text) Then
             Else
-                sql = "update dizionario set Portoghese = '" & Replace(Stringa, "'", "''") & "' where italiano = '" & Replace(IT.Text, "'", "''") & "'"
-                EseguiSqlComm(sql)
-                sql = "update dizionario set Portoghese = '" & Replace(Stringa, "'", "''") & "' where id = " & C_Riga
-                EseguiSqlComm(sql)
+                Stringa = PO.Text
+                If IsNt(C_Riga) Then
+                    sql = "update dizionario set Portoghese = '" & Replace(Stringa, "'", "''") & "' where italiano = '" & Replace(IT.Text, "'", "''") & "'"
+                    EseguiSqlComm(sql)
+                Else
+                    sql = "update dizionario set Portoghese = '" & Replace(Stringa, "'", "''") & "' where italiano = '" & Replace(IT.Text, "'", "''") & "'"
+                    EseguiSqlComm(sql)
+                    sql = "update dizionario set Portoghese = '" & Replace(Stringa, "'", "''") & "' where id = " & C_Riga
+                    EseguiSqlComm(sql)
+                End If
+                Ridimensiona()
             End If
-            Ridimensiona()
         End If
         eventArgs.KeyChar = Chr(KeyAscii)
         If KeyAscii = 0 Then
