@@ -103,14 +103,15 @@ B:
 
         Id_Progetto = C_ProgettoRendiconto
         rrcd4.Fields("IdSedeCompetenza").Value = C_SedeCompetenza
-' From here on any run-time error is ignored and execution continues with the next statement. This
-' stays in force for the rest of the procedure, so a field write that fails leaves that field
-' unwritten without any message.
+' A run-time error on the next three field writes is ignored and execution continues with the next
+' statement, so a write that fails leaves that field unwritten without any message. After them,
+' errors go to ERR_HANDLER.
 On Error Resume Next
         rrcd4.Fields("IdSedeAmm").Value = C_SedeAmm
 On Error Resume Next
         rrcd4.Fields("DValuta").Value = 0
         rrcd4.Fields("AValuta").Value = 0
+On Error GoTo ERR_HANDLER
 
         ' A negative amount is moved to the opposite column as a positive value, so every amount
         ' column holds zero or more. For example, europrelievi = -50 becomes eurodepositi = 50 and
@@ -219,6 +220,7 @@ On Error Resume Next
 On Error Resume Next
             rrcd4.Fields("DValuta").Value = 0
             rrcd4.Fields("AValuta").Value = 0
+On Error GoTo ERR_HANDLER
 
             If rrcd4.Fields("europrelievi").Value < 0 Then
                 rrcd4.Fields("eurodepositi").Value = rrcd4.Fields("europrelievi").Value * -1
@@ -310,6 +312,7 @@ On Error Resume Next
 On Error Resume Next
             rrcd4.Fields("DValuta").Value = 0
             rrcd4.Fields("AValuta").Value = 0
+On Error GoTo ERR_HANDLER
 
             If rrcd4.Fields("europrelievi").Value < 0 Then
                 rrcd4.Fields("eurodepositi").Value = rrcd4.Fields("europrelievi").Value * -1
@@ -395,11 +398,13 @@ On Error Resume Next
 
             Id_Progetto = C_ProgettoRendiconto
             rrcd4.Fields("IdSedeCompetenza").Value = C_SedeCompetenza
+On Error Resume Next
             rrcd4.Fields("IdSedeAmm").Value = C_SedeAmm
 
 On Error Resume Next
             rrcd4.Fields("DValuta").Value = 0
             rrcd4.Fields("AValuta").Value = 0
+On Error GoTo ERR_HANDLER
 
             If rrcd4.Fields("europrelievi").Value < 0 Then
                 rrcd4.Fields("eurodepositi").Value = rrcd4.Fields("europrelievi").Value * -1
@@ -480,6 +485,7 @@ On Error Resume Next
 
             Id_Progetto = C_ProgettoRendiconto
             rrcd4.Fields("IdSedeCompetenza").Value = C_SedeCompetenza
+On Error Resume Next
             rrcd4.Fields("IdSedeAmm").Value = C_SedeAmm
 
 
@@ -491,6 +497,7 @@ On Error Resume Next
 On Error Resume Next
             rrcd4.Fields("DValuta").Value = 0
             rrcd4.Fields("AValuta").Value = 0
+On Error GoTo ERR_HANDLER
 
             If rrcd4.Fields("europrelievi").Value < 0 Then
                 rrcd4.Fields("eurodepositi").Value = rrcd4.Fields("europrelievi").Value * -1
@@ -596,6 +603,7 @@ On Error Resume Next
 On Error Resume Next
             rrcd4.Fields("DValuta").Value = 0
             rrcd4.Fields("AValuta").Value = 0
+On Error GoTo ERR_HANDLER
 
             If rrcd4.Fields("europrelievi").Value < 0 Then
                 rrcd4.Fields("eurodepositi").Value = rrcd4.Fields("europrelievi").Value * -1
@@ -677,11 +685,13 @@ On Error Resume Next
 
             Id_Progetto = C_ProgettoRendiconto
             rrcd4.Fields("IdSedeCompetenza").Value = C_SedeCompetenza
+On Error Resume Next
             rrcd4.Fields("IdSedeAmm").Value = C_SedeAmm
 
 On Error Resume Next
             rrcd4.Fields("DValuta").Value = 0
             rrcd4.Fields("AValuta").Value = 0
+On Error GoTo ERR_HANDLER
 
             If rrcd4.Fields("europrelievi").Value < 0 Then
                 rrcd4.Fields("eurodepositi").Value = rrcd4.Fields("europrelievi").Value * -1
@@ -748,9 +758,15 @@ Fine:
         rs = Nothing
         Close_rrcd()
         Exit Sub
+Annulla:
+On Error Resume Next
+        rrcd4.CancelUpdate()
+        rrcd4.Close()
+        Close_rrcd()
+        Exit Sub
 ERR_HANDLER:
         MsgBox(Err.Description)
-        Resume Fine
+        Resume Annulla
 
 
     End Sub
