@@ -197,8 +197,6 @@ lBL_Where_7_2020:
 			
 			CaricaCB(DataCombo3, StringaCaricaValute(C_SedeCompetenza), "descrizione", "id")
 			
-			CaricaCB(DataCombo3, "SELECT Valute.Id, Valute.Descrizione From Valute  ORDER BY Valute.Descrizione", "descrizione", "id")
-			
 			' Errors raised earlier in this procedure are not covered; only the cursor reset runs
 			' under Resume Next.
 			On Error Resume Next
