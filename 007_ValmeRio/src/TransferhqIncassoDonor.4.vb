@@ -212,6 +212,7 @@ Partial Friend Class TransferhqIncassoDonor
                     .Select(0, Len(.Text))
                 End With
                 Iddate.Focus()
+                Exit Sub
             Else
                 If valida = True Then
                     Iddate.Text = Val_Data
@@ -316,6 +317,7 @@ Partial Friend Class TransferhqIncassoDonor
         ' No matching record leaves the form fields as they were.
         If rs.EOF = True Then
             rs.Close()
+            Me.Cursor = System.Windows.Forms.Cursors.Default
             Exit Sub
         End If
         If IsNt(rs.Fields(1).Value) = False Then Iddate.Text = rs.Fields(1).Value
@@ -409,6 +411,7 @@ Partial Friend Class TransferhqIncassoDonor
         cmdCerca.Parameters.Append(cmdCerca.CreateParameter("numerotransazione", ADODB.DataTypeEnum.adVarWChar, ADODB.ParameterDirectionEnum.adParamInput, Math.Max(1, Len(Numerotransazione.Text)), Numerotransazione.Text))
         ' rrcd1 is a shared recordset; Close_rrcd releases it once both updates are done.
         rrcd1.Open(cmdCerca, , ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+        Try
         If rrcd1.EOF = True Then rrcd1.AddNew()
         With rrcd1
 
@@ -459,6 +462,11 @@ Partial Friend Class TransferhqIncassoDonor
         ' Update stores that id.
         rrcd1.Fields("id").Value = rrcd1.Fields("IdSede1").Value * 10000000 + rrcd1.Fields("IdAutonumber").Value
         rrcd1.Update()
+        Catch
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            Close_rrcd()
+            Throw
+        End Try
         Close_rrcd()
     End Sub
 End Class
