@@ -158,16 +158,15 @@ Reinizio:
         rrcd4.Fields("idprogettorendiconto").Value = C_ProgettoRendiconto
         VariabiliComuni.Id_Progetto = C_ProgettoRendiconto
         rrcd4.Fields("IdSedeCompetenza").Value = C_SedeCompetenza
-        ' Once set, On Error Resume Next stays in force until the procedure ends. From here on, a
-        ' failing field assignment, rate lookup or Update is skipped and execution continues with
-        ' the next statement.
-        On Error Resume Next
+        ' From here on, a failing field assignment, rate lookup or Update jumps to the error
+        ' block at the end, which shows the message and stops the posting of further lines.
+        On Error GoTo ErrDescrizione
         rrcd4.Fields("IdSedeAmm").Value = C_SedeAmm
         If F_UsaBadge(rrcd4.Fields("idconto").Value) = True Then
             rrcd4.Fields("Badge").Value = N_Badge
         End If
 
-        On Error Resume Next
+        On Error GoTo ErrDescrizione
         rrcd4.Fields("DValuta").Value = 0
         rrcd4.Fields("AValuta").Value = 0
         ' Each side must stay non-negative. A negative amount moves, made positive, to the
@@ -270,13 +269,13 @@ Reinizio:
             rrcd4.Fields("idprogettorendiconto").Value = C_ProgettoRendiconto
             VariabiliComuni.Id_Progetto = C_ProgettoRendiconto
             rrcd4.Fields("IdSedeCompetenza").Value = C_SedeCompetenza
-            On Error Resume Next
+            On Error GoTo ErrDescrizione
             rrcd4.Fields("IdSedeAmm").Value = C_SedeAmm
             If F_UsaBadge(rrcd4.Fields("idconto").Value) = True Then
                 rrcd4.Fields("Badge").Value = N_Badge
             End If
 
-            On Error Resume Next
+            On Error GoTo ErrDescrizione
             rrcd4.Fields("DValuta").Value = 0
             rrcd4.Fields("AValuta").Value = 0
             If rrcd4.Fields("europrelievi").Value < 0 Then
@@ -359,13 +358,13 @@ Reinizio:
             rrcd4.Fields("idprogettorendiconto").Value = C_ProgettoRendiconto
             VariabiliComuni.Id_Progetto = C_ProgettoRendiconto
             rrcd4.Fields("IdSedeCompetenza").Value = C_SedeCompetenza
-            On Error Resume Next
+            On Error GoTo ErrDescrizione
             rrcd4.Fields("IdSedeAmm").Value = C_SedeAmm
             If F_UsaBadge(rrcd4.Fields("idconto").Value) = True Then
                 rrcd4.Fields("Badge").Value = N_Badge
             End If
 
-            On Error Resume Next
+            On Error GoTo ErrDescrizione
             rrcd4.Fields("DValuta").Value = 0
             rrcd4.Fields("AValuta").Value = 0
             If rrcd4.Fields("europrelievi").Value < 0 Then
@@ -459,7 +458,7 @@ Reinizio:
                 rrcd4.Fields("Badge").Value = N_Badge
             End If
 
-            On Error Resume Next
+            On Error GoTo ErrDescrizione
             rrcd4.Fields("DValuta").Value = 0
             rrcd4.Fields("AValuta").Value = 0
             If rrcd4.Fields("europrelievi").Value < 0 Then
@@ -547,7 +546,7 @@ Reinizio:
                 rrcd4.Fields("Badge").Value = N_Badge
             End If
 
-            On Error Resume Next
+            On Error GoTo ErrDescrizione
             rrcd4.Fields("DValuta").Value = 0
             rrcd4.Fields("AValuta").Value = 0
             If rrcd4.Fields("europrelievi").Value < 0 Then
@@ -643,13 +642,13 @@ VaiNumerotransazione:
             rrcd4.Fields("idprogettorendiconto").Value = C_ProgettoRendiconto
             VariabiliComuni.Id_Progetto = C_ProgettoRendiconto
             rrcd4.Fields("IdSedeCompetenza").Value = C_SedeCompetenza
-            On Error Resume Next
+            On Error GoTo ErrDescrizione
             rrcd4.Fields("IdSedeAmm").Value = C_SedeAmm
             If F_UsaBadge(rrcd4.Fields("idconto").Value) = True Then
                 rrcd4.Fields("Badge").Value = N_Badge
             End If
 
-            On Error Resume Next
+            On Error GoTo ErrDescrizione
             rrcd4.Fields("DValuta").Value = 0
             rrcd4.Fields("AValuta").Value = 0
             If rrcd4.Fields("europrelievi").Value < 0 Then
@@ -735,7 +734,7 @@ VaiNumerotransazione:
                 rrcd4.Fields("Badge").Value = N_Badge
             End If
 
-            On Error Resume Next
+            On Error GoTo ErrDescrizione
             rrcd4.Fields("DValuta").Value = 0
             rrcd4.Fields("AValuta").Value = 0
             If rrcd4.Fields("europrelievi").Value < 0 Then
@@ -772,6 +771,7 @@ VaiNumerotransazione:
 
 ' The link step is reached both after normal posting and from the error block.
 Aggtransazionicp:
+        On Error Resume Next
 
         rs22 = rrcd3
         ' Links are looked up by the first transaction number and the current location.
