@@ -391,10 +391,11 @@ wdl1:
             Me.Close()
             Exit Sub
 errore:
+            Me.Cursor = System.Windows.Forms.Cursors.Default
             MsgBox(Err.Description)
-            ' After the message, execution resumes at the line after the one that failed, so the
-            ' remaining reset steps still run and the form closes.
-            Resume Next
+            ' After the message, the sub exits without the reset steps, and the form stays open
+            ' with the entered data.
+            Exit Sub
 
         End If
     End Sub
