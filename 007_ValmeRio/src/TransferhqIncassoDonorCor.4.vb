@@ -110,10 +110,10 @@ Inherits System.Windows.Forms.Form
 				C_SedeAmm = C_SedeCompetenza
 				ComboSedeAmm.Text = CaricaValore("elencosedi", "città", "idsede", C_SedeAmm)
 			End If
+			ComboSede.Text = CaricaValore("elencosedi", "città", "idsede", C_SedeCompetenza)
 		End If
 		
 		
-		ComboSede.Text = CaricaValore("elencosedi", "città", "idsede", C_SedeCompetenza)
 		' A preset project opens the form in project mode; otherwise an existing transfer is
 		' shown, or the fields start at zero.
 		If Not IsNt(Id_Progetto) Then
@@ -268,9 +268,9 @@ Inherits System.Windows.Forms.Form
 					Iddate.Text = Val_Data
 					DcProgetto.Focus()
 				End If
+				DcProgetto.Focus()
 			End If
 			
-			DcProgetto.Focus()
 		End If
 Uscita: 
 		eventArgs.KeyChar = Chr(KeyAscii)
