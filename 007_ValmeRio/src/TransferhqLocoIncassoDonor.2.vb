@@ -30,6 +30,7 @@ Partial Friend Class TransferhqLocoIncassoDonor
         ' otherwise a new row is added. Calling this again with the same number never creates a
         ' duplicate.
         rrcd1.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockOptimistic)
+        Try
         With rrcd1
             If .EOF Then
                 .AddNew()
@@ -98,6 +99,12 @@ Partial Friend Class TransferhqLocoIncassoDonor
             ' The recordset is closed here so the next Open call on rrcd1 does not fail.
             .Close()
         End With
+        Finally
+            If rrcd1.State = ObjectStateEnum.adStateOpen Then
+                If rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+                rrcd1.Close()
+            End If
+        End Try
 
     End Sub
 
@@ -114,6 +121,7 @@ Partial Friend Class TransferhqLocoIncassoDonor
         sql = "select * from " & NomeTabella & " where numerotransazione  = " & Val(Me.Numerotransazione.Text) & " and idsede = " & Id_SedeGlobale
 
         rrcd1.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockOptimistic)
+        Try
         With rrcd1
             If .EOF Then
                 .AddNew()
@@ -171,6 +179,12 @@ Partial Friend Class TransferhqLocoIncassoDonor
             .Update()
             .Close()
         End With
+        Finally
+            If rrcd1.State = ObjectStateEnum.adStateOpen Then
+                If rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+                rrcd1.Close()
+            End If
+        End Try
 
     End Sub
 
