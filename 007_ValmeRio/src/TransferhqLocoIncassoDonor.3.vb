@@ -30,6 +30,7 @@ Partial Class TransferhqLocoIncassoDonor
         ' The recordset is opened only to append rows (cursor type 1 and lock type 2, keyset and
         ' pessimistic in ADO). No selected row is read.
         TblOutput = "select * from PartitaDoppia where idtransazione = 0"
+        On Error GoTo ErrIncasso
         rrcd4.Open(TblOutput, cn, 1, 2)
         ' Xx receives the transaction number shared by every line of the income transaction.
         ' NumerotransazioneIncasso shows it, and the link row reads it back from there.
@@ -594,6 +595,15 @@ L1:
         End With
         Close_rrcd()
 
+        Exit Sub
+ErrIncasso:
+        MsgBox(Err.Description)
+        If rrcd4.State <> 0 Then
+            If rrcd4.EditMode <> 0 Then rrcd4.CancelUpdate()
+            rrcd4.Close()
+        End If
+        ' No line was written yet; the empty transfer number tells Command1_Click to stop.
+        Numerotransazione.Text = ""
         Exit Sub
 ChkErr:
         MsgBox(Err.Description)

@@ -444,6 +444,12 @@ Partial Friend Class TransferhqLocoIncassoDonor
 		' Id_Progetto, TblInput3 and N_Badge are set before these two calls, which run in this
 		' order. They read shared values rather than arguments.
 		Call Aggiorna_LggIncassoInLoco()
+		' A posting that failed (ErrIncasso) leaves the transfer number empty: nothing else is saved
+		' and the entry stays on the form.
+		If IsNt(Numerotransazione.Text) Then
+			Me.Cursor = System.Windows.Forms.Cursors.Default
+			Exit Sub
+		End If
 		
 		Call SalvataggioIncassoInLoco()
 		
