@@ -191,6 +191,10 @@ Partial Friend Class TransferhqLocoIncassoDonor
 		If IsNt(C_ProgettoRendiconto) Then
 			Exit Sub
 		End If
+		If Not IsDate(Iddate.Text) Then
+			Iddate.Focus()
+			Exit Sub
+		End If
 		
 		If Not ControllaDate(CDate(Iddate.Text), CDate(Iddate.Text), C_ProgettoRendiconto, Id_SedeGlobale) Then
 			Call MsgBox(S_WrongDate, MsgBoxStyle.Critical)
