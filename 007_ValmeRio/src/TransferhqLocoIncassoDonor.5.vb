@@ -348,7 +348,9 @@ Partial Friend Class TransferhqLocoIncassoDonor
 						DcProgetto.Focus()
 					End If
 				End If
-				DcProgetto.Focus()
+				If Not (valida = False And IsNothing.IsNt(Val_Data) = False) Then
+					DcProgetto.Focus()
+				End If
 			End If
 
 
