@@ -10,6 +10,7 @@ Partial Class TransferhqLocoIncassoDonorCorr
         ' and office is overwritten, so saving twice updates the same entry.
         sql = "select * from " & NomeTabella & " where numerotransazione  = " & Val(NumerotransazioneIncasso.Text) & " and idsede = " & Sede_Passaggio
         rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
+        Try
         With rrcd1
             ' The key fields are set only when a new row is added. An existing row keeps its own.
             If .EOF Then
@@ -66,6 +67,12 @@ Partial Class TransferhqLocoIncassoDonorCorr
             ' rrcd1 is shared, so it must be closed before the next Open.
             .Close()
         End With
+        Finally
+            If rrcd1.State = ADODB.ObjectStateEnum.adStateOpen Then
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+                rrcd1.Close()
+            End If
+        End Try
     End Sub
 
 
@@ -73,12 +80,13 @@ Partial Class TransferhqLocoIncassoDonorCorr
         If IsNothing.IsNt(Numerotransazione.Text) Then Exit Sub
         ' SALVATAGGIO PRELIEVO
         NomeTabella = "InserimentoProgetto" + Controlla_stringa(NomePc)
-        sql = "select * from " & NomeTabella & " where numerotransazione  = " & Val(NumerotransazioneIncasso.Text) & " and idsede = " & Sede_Passaggio
+        sql = "select * from " & NomeTabella & " where numerotransazione  = " & Val(Numerotransazione.Text) & " and idsede = " & Sede_Passaggio
         rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
+        Try
         With rrcd1
             If .EOF Then
                 .AddNew()
-                .Fields("numerotransazione").Value = NumerotransazioneIncasso.Text
+                .Fields("numerotransazione").Value = Numerotransazione.Text
                 .Fields("idsede").Value = Sede_Passaggio
             End If
 
@@ -122,6 +130,12 @@ Partial Class TransferhqLocoIncassoDonorCorr
             .Close()
 
         End With
+        Finally
+            If rrcd1.State = ADODB.ObjectStateEnum.adStateOpen Then
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+                rrcd1.Close()
+            End If
+        End Try
     End Sub
 
 End Class
