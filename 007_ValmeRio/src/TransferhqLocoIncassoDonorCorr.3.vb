@@ -16,6 +16,8 @@ Partial Friend Class TransferhqLocoIncassoDonorCorr
         Dim C_prima As Double
         ' Account id of the row being built, used for the contact and badge checks.
         Dim X As Double
+        ' Set once Errore has resumed at label 28.
+        Dim B_Ripreso As Boolean
         On Error GoTo Errore
 
         ' Only project ids above 10000001 set the office from the project. 10000001 is the same
@@ -617,9 +619,11 @@ Partial Friend Class TransferhqLocoIncassoDonorCorr
         ' Stops here so normal completion does not fall into the error handler.
         Exit Sub
 Errore:
-        ' Shows the error and continues at label 28, so the link row and balances are still
-        ' updated after a failure.
+        ' Shows the error and continues at label 28 once, so the link row and balances are still
+        ' updated after a failure. A further error ends the procedure.
         MsgBox(Err.Description)
+        If B_Ripreso Then Exit Sub
+        B_Ripreso = True
 
         Resume 28
     End Sub
