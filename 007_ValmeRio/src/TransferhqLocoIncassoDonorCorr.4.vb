@@ -113,7 +113,7 @@ Partial Friend Class TransferhqLocoIncassoDonorCorr
                     ComboSede.Enabled = True
                     ComboSede.Focus()
                 Else
-                    ComboSede.Enabled = False
+                    ComboSede.Enabled = True
                     DataCombo3.Focus()
                 End If
             End If
