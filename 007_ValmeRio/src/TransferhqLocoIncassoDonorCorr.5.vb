@@ -276,7 +276,7 @@ dimmichitesei:
 				Iddate.Text = Val_Data
                 DcProgetto.Focus()
             End If
-            DcProgetto.Focus()
+            If Not (valida = False And Not IsNt(Val_Data)) Then DcProgetto.Focus()
         End If
 hell:
         eventArgs.KeyChar = Chr(KeyAscii)
@@ -381,7 +381,7 @@ hell:
             End If
             ' The rate is gross / net to 6 decimals, computed only for currency ids above 1001.
             ' Example: gross 1500,00 and net 1200,00 give 1.250000.
-            If Not IsNt(NetTransferred.Text) And C_Valuta_2 > 1001 Then
+            If Not IsNt(NetTransferred.Text) AndAlso CDbl(NetTransferred.Text) <> 0 And C_Valuta_2 > 1001 Then
                 xRate = Math.Round(((Grossbirr.Text) / NetTransferred.Text), 6)
                 ExchangeRate.Text = FormatNumber(xRate, 6)
             ElseIf C_Valuta_2 = 1001 Then
