@@ -272,7 +272,7 @@ L0:
         If Controlla_primanota.F_Spuntato(Me.Numerotransazione.Text, Sede_Passaggio) Or Controlla_primanota.F_Spuntato(Me.NumerotransazioneIncasso.Text, Sede_Passaggio) Then Me.Check2.CheckState = 1
         Me.ComboSede.Text = CaricaValoriControlli.CaricaValore("elencosedi", "città", "idsede", C_SedeCompetenza)
         Me.ComboSedeAmm.Text = CaricaValoriControlli.CaricaValore("elencosedi", "città", "idsede", C_SedeAmm)
-        Me.DCBanca1.Text = (CaricaValoriControlli.CaricaValore("conti", "Nomeconto", "idconto", C_contobanca))
+        Me.DCBanca1.Text = (CaricaValoriControlli.CaricaValore("conti", "NomeConto + ' ' +  contoreport", "idconto", C_contobanca))
         Me.Combo7.Text = (CaricaValoriControlli.CaricaValore("conti", "nomeconto", "idconto", F_AvereIntroitiLocoDonor))
         Me.DcProgetto.Text = (CaricaValoriControlli.CaricaValore("progetti", "titolobreve", "id", C_ProgettoRendiconto))
         Me.DataCombo3.Text = (CaricaValoriControlli.CaricaValore("valute", "descrizione", "id", C_Valuta_2))
