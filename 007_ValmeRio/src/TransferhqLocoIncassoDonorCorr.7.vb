@@ -10,8 +10,8 @@ Partial Friend Class TransferhqLocoIncassoDonorCorr
         If Me.ComboLingua.Text = "" Then Exit Sub
         ' The picker hides once a language is chosen; nothing in this class shows it again.
         Me.ComboLingua.Visible = False
-        ' The captions follow Id_LinguaClient, not the combo text, so the choice only changes them
-        ' if Id_LinguaClient already holds the new code.
+        ' The captions follow Id_LinguaClient, so the chosen code is stored there first.
+        Id_LinguaClient = Me.ComboLingua.Text
         Call TraduciFormTransferhqLocoIncassoDonorCorr()
 
     End Sub
@@ -42,6 +42,7 @@ Partial Friend Class TransferhqLocoIncassoDonorCorr
         If KeyAscii = 13 Or KeyAscii = 9 Then
             If Me.ComboLingua.Text <> "" Then
                 Me.ComboLingua.Visible = False
+                Id_LinguaClient = Me.ComboLingua.Text
                 Call TraduciFormTransferhqLocoIncassoDonorCorr()
             End If
         End If
