@@ -17,6 +17,9 @@ Partial Friend Class TransferhqToHq
         If IsNt(NetTransferred.Text) = True Then
             Exit Sub
         End If
+        If IsNumeric(grossbirr.Text) = False OrElse IsNumeric(NetTransferred.Text) = False OrElse IsNumeric(received.Text) = False OrElse CDbl(NetTransferred.Text) = 0 Then
+            Exit Sub
+        End If
         ' The rate is recomputed from the gross and net amounts, so whatever was typed in the box
         ' is replaced. For example, 5500 gross over 100 net gives 55.000000.
         ExchangeRate.Text = Math.Round(grossbirr.Text / NetTransferred.Text, 6)
@@ -60,7 +63,8 @@ Partial Friend Class TransferhqToHq
         End If
 
         ' The recordset is opened only to append the new ledger rows, with a pessimistic lock
-        ' while they are added.
+        ' while they are added. A failing row, rate lookup or link record jumps to Errore.
+        On Error GoTo Errore
         TblOutput = "select * from partitadoppia where idtransazione =0"
         rrcd4.Open(TblOutput, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         rrcd4.AddNew()
@@ -130,6 +134,7 @@ Partial Friend Class TransferhqToHq
         End If
         rrcd4.Fields("DValuta").Value = rrcd4.Fields("importodepositi").Value * 0
         rrcd4.Fields("AValuta").Value = rrcd4.Fields("importoprelievi").Value * 0
+        On Error GoTo Errore
 
         ' Reporting amounts are the local amounts times the reporting rate for this currency,
         ' report date and reporting project.
@@ -212,6 +217,7 @@ Partial Friend Class TransferhqToHq
         End If
         rrcd4.Fields("DValuta").Value = rrcd4.Fields("importodepositi").Value * 0
         rrcd4.Fields("AValuta").Value = rrcd4.Fields("importoprelievi").Value * 0
+        On Error GoTo Errore
 
         rrcd4.Fields("Darerendiconto").Value = rrcd4.Fields("importodepositi").Value * F_TassoRendiconto(StringaValuta(rrcd4.Fields("IdValuta").Value), rrcd4.Fields("DataReport").Value, rrcd4.Fields("idprogettorendiconto").Value)
 
@@ -272,6 +278,7 @@ Partial Friend Class TransferhqToHq
             End If
             rrcd4.Fields("DValuta").Value = rrcd4.Fields("importodepositi").Value * 0
             rrcd4.Fields("AValuta").Value = rrcd4.Fields("importoprelievi").Value * 0
+            On Error GoTo Errore
 
             rrcd4.Fields("Darerendiconto").Value = rrcd4.Fields("importodepositi").Value * F_TassoRendiconto(StringaValuta(rrcd4.Fields("IdValuta").Value), rrcd4.Fields("DataReport").Value, rrcd4.Fields("idprogettorendiconto").Value)
 
@@ -349,6 +356,7 @@ Partial Friend Class TransferhqToHq
         End If
         rrcd4.Fields("DValuta").Value = rrcd4.Fields("importodepositi").Value * 0
         rrcd4.Fields("AValuta").Value = rrcd4.Fields("importoprelievi").Value * 0
+        On Error GoTo Errore
 
         rrcd4.Fields("Darerendiconto").Value = rrcd4.Fields("importodepositi").Value * F_TassoRendiconto(StringaValuta(rrcd4.Fields("IdValuta").Value), rrcd4.Fields("DataReport").Value, rrcd4.Fields("idprogettorendiconto").Value)
 
@@ -423,6 +431,7 @@ Partial Friend Class TransferhqToHq
         End If
         rrcd4.Fields("DValuta").Value = rrcd4.Fields("importodepositi").Value * 0
         rrcd4.Fields("AValuta").Value = rrcd4.Fields("importoprelievi").Value * 0
+        On Error GoTo Errore
 
         rrcd4.Fields("Darerendiconto").Value = rrcd4.Fields("importodepositi").Value * F_TassoRendiconto(StringaValuta(rrcd4.Fields("IdValuta").Value), rrcd4.Fields("DataReport").Value, rrcd4.Fields("idprogettorendiconto").Value)
 
@@ -486,6 +495,14 @@ L0:
         EseguiSqlComm("update partitadoppia set europrelievi = 0 where europrelievi is null")
         Exit Sub
         Resume L0
+Errore:
+        ' The error is shown instead of the record number. The row being added is dropped and the
+        ' recordset closed, so the next save can open it again.
+        MsgBox(Err.Description)
+        If rrcd4.State <> 0 Then
+            If rrcd4.EditMode <> 0 Then rrcd4.CancelUpdate()
+            rrcd4.Close()
+        End If
     End Sub
 
 
