@@ -65,14 +65,14 @@ Partial Friend Class TransferhqToHq
             Bankcharges.Text = "0,00"
         End If
 
-        If IsNt(NetTransferred.Text) = False Then
+        If IsNt(NetTransferred.Text) = False AndAlso IsNumeric(NetTransferred.Text) AndAlso IsNumeric(grossbirr.Text) AndAlso CDbl(NetTransferred.Text) <> 0 Then
             ' Exchange rate is gross divided by net, rounded to six decimals. For example, gross
             ' 1000 and net 25 give 40.000000. It is recomputed each time bank charges lose focus.
             xRate_C = CDec(Math.Round(CDbl(grossbirr.Text) / CDbl(NetTransferred.Text), 6))
             ExchangeRate.Text = FormatNumber(xRate_C, 6)
             Exit Sub
         End If
-        ' When IsNt(NetTransferred.Text) is True the rate falls back to 1.
+        ' When net or gross is missing or not numeric, or net is zero, the rate falls back to 1.
         xRate_C = 1
         ExchangeRate.Text = FormatNumber(xRate_C, 6)
     End Sub
