@@ -23,8 +23,8 @@ Partial Friend Class TransferhqToHq
         If Not IsNumeric(grossbirr.Text) Then
             grossbirr.Text = "0,00"
         End If
-        If Not IsNumeric(grossbirr.Text) Then
-            grossbirr.Text = "0,00"
+        If Not IsNumeric(NetTransferred.Text) Then
+            NetTransferred.Text = "0,00"
         End If
         If Not IsNumeric(Bankcharges.Text) Then
             Bankcharges.Text = "0,00"
