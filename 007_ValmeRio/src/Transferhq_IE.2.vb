@@ -38,7 +38,8 @@ Partial Friend Class Transferhq_IE
     rs = Nothing
     Exit Function
 errori:
-    Resume Next
+    ' The failure is shown, and the result stays False.
+    MsgBox(Err.Description)
   End Function
 
 End Class
