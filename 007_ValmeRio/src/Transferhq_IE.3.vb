@@ -15,6 +15,8 @@ Partial Class Transferhq_IE
         Dim Differenza As Decimal
         Dim NrTransRiga As Integer
         Dim C_idsede As Integer
+        ' Set once Errori has resumed at Errori1, so a second error ends the procedure.
+        Dim B_Ripreso As Boolean
 
         ' Only project ids above 10000001 move C_SedeC to the project's sede. The transfer and
         ' bank rows use 10000001 itself as idprogetto.
@@ -87,13 +89,11 @@ condizione1:
         TblOutput = "select * from partitadoppia where idtransazione =0"
 
         rrcd4.Open(TblOutput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-        ' A negative gross amount records a reversal. The jump comes before On Error Resume
-        ' Next, so in condizione2 errors are not suppressed until its own On Error Resume
-        ' Next.
+        ' From here on, a failing field assignment or Update jumps to Errori, which shows the
+        ' error instead of the record number.
+        On Error GoTo Errori
+        ' A negative gross amount records a reversal.
         If grossbirr.Text < 0 Then GoTo condizione2
-        ' From here on, a failing field assignment or Update is skipped and the next statement
-        ' runs, with no message shown.
-        On Error Resume Next
 
         rrcd4.AddNew()
         rrcd4.Fields("idprogetto").Value = 10000001
@@ -143,7 +143,7 @@ condizione1:
         rrcd4.Fields("idprogettorendiconto").Value = C_progetto_Crendiconto_C
         rrcd4.Fields("IdSedeCompetenza").Value = C_SedeC
         rrcd4.Fields("IdSedeAmm").Value = C_SedeAmm
-        On Error Resume Next
+        On Error GoTo Errori
         ' Keeps every amount column non-negative: a negative amount is moved, with its sign
         ' flipped, to the opposite column. In each pair the withdrawal check runs before the
         ' deposit check, and a moved value is positive, so the second check never moves it
@@ -164,7 +164,7 @@ condizione1:
             rrcd4.Fields("importoprelievi").Value = rrcd4.Fields("importodepositi").Value * -1
             rrcd4.Fields("importodepositi").Value = 0
         End If
-        On Error Resume Next
+        On Error GoTo Errori
         rrcd4.Fields("DValuta").Value = 0
         rrcd4.Fields("AValuta").Value = 0
         ' For currency id 1001 the local columns mirror the euro columns. This step comes
@@ -246,7 +246,7 @@ condizione1:
             rrcd4.Fields("importoprelievi").Value = rrcd4.Fields("importodepositi").Value * -1
             rrcd4.Fields("importodepositi").Value = 0
         End If
-        On Error Resume Next
+        On Error GoTo Errori
         rrcd4.Fields("DValuta").Value = 0
         rrcd4.Fields("AValuta").Value = 0
         If rrcd4.Fields("IdValuta").Value = 1001 Then
@@ -324,7 +324,7 @@ condizione1:
             rrcd4.Fields("importoprelievi").Value = rrcd4.Fields("importodepositi").Value * -1
             rrcd4.Fields("importodepositi").Value = 0
         End If
-        On Error Resume Next
+        On Error GoTo Errori
         rrcd4.Fields("DValuta").Value = 0
         rrcd4.Fields("AValuta").Value = 0
         If rrcd4.Fields("IdValuta").Value = 1001 Then
@@ -355,8 +355,7 @@ condizione0:
         ' Editing a negative entry goes to condizione4, which rewrites it as a reversal.
         If grossbirr.Text < 0 Then GoTo condizione4
         ' Errors from here jump to Errori, which shows the message and resumes at the
-        ' correction. The On Error Resume Next further down replaces this handler for the rest
-        ' of the path.
+        ' correction.
         On Error GoTo Errori
         ' An edit rewrites the whole entry. Every row of this number for Sede_Passaggio is
         ' deleted, and the rows are inserted again from the form.
@@ -432,7 +431,7 @@ condizione0:
             rrcd4.Fields("importoprelievi").Value = rrcd4.Fields("importodepositi").Value * -1
             rrcd4.Fields("importodepositi").Value = 0
         End If
-        On Error Resume Next
+        On Error GoTo Errori
         rrcd4.Fields("DValuta").Value = 0
         rrcd4.Fields("AValuta").Value = 0
         If rrcd4.Fields("IdValuta").Value = 1001 Then
@@ -504,7 +503,7 @@ condizione0:
             rrcd4.Fields("importoprelievi").Value = rrcd4.Fields("importodepositi").Value * -1
             rrcd4.Fields("importodepositi").Value = 0
         End If
-        On Error Resume Next
+        On Error GoTo Errori
         rrcd4.Fields("DValuta").Value = 0
         rrcd4.Fields("AValuta").Value = 0
         If rrcd4.Fields("IdValuta").Value = 1001 Then
@@ -581,7 +580,7 @@ condizione0:
             rrcd4.Fields("importoprelievi").Value = rrcd4.Fields("importodepositi").Value * -1
             rrcd4.Fields("importodepositi").Value = 0
         End If
-        On Error Resume Next
+        On Error GoTo Errori
         rrcd4.Fields("DValuta").Value = 0
         rrcd4.Fields("AValuta").Value = 0
         If rrcd4.Fields("IdValuta").Value = 1001 Then
@@ -645,7 +644,7 @@ condizione2:
         rrcd4.Fields("idprogettorendiconto").Value = C_progetto_Crendiconto_C
         rrcd4.Fields("IdSedeCompetenza").Value = C_SedeC
         rrcd4.Fields("IdSedeAmm").Value = C_SedeAmm
-        On Error Resume Next
+        On Error GoTo Errori
         If rrcd4.Fields("europrelievi").Value < 0 Then
             rrcd4.Fields("eurodepositi").Value = rrcd4.Fields("europrelievi").Value * -1
             rrcd4.Fields("europrelievi").Value = 0
@@ -662,7 +661,7 @@ condizione2:
             rrcd4.Fields("importoprelievi").Value = rrcd4.Fields("importodepositi").Value * -1
             rrcd4.Fields("importodepositi").Value = 0
         End If
-        On Error Resume Next
+        On Error GoTo Errori
         rrcd4.Fields("DValuta").Value = 0
         rrcd4.Fields("AValuta").Value = 0
         If rrcd4.Fields("IdValuta").Value = 1001 Then
@@ -728,7 +727,7 @@ condizione2:
             rrcd4.Fields("importoprelievi").Value = rrcd4.Fields("importodepositi").Value * -1
             rrcd4.Fields("importodepositi").Value = 0
         End If
-        On Error Resume Next
+        On Error GoTo Errori
         rrcd4.Fields("DValuta").Value = 0
         rrcd4.Fields("AValuta").Value = 0
         If rrcd4.Fields("IdValuta").Value = 1001 Then
@@ -800,7 +799,7 @@ condizione2:
             rrcd4.Fields("importoprelievi").Value = rrcd4.Fields("importodepositi").Value * -1
             rrcd4.Fields("importodepositi").Value = 0
         End If
-        On Error Resume Next
+        On Error GoTo Errori
         rrcd4.Fields("DValuta").Value = 0
         rrcd4.Fields("AValuta").Value = 0
         If rrcd4.Fields("IdValuta").Value = 1001 Then
@@ -898,7 +897,7 @@ condizione4:
             rrcd4.Fields("importoprelievi").Value = rrcd4.Fields("importodepositi").Value * -1
             rrcd4.Fields("importodepositi").Value = 0
         End If
-        On Error Resume Next
+        On Error GoTo Errori
         rrcd4.Fields("DValuta").Value = 0
         rrcd4.Fields("AValuta").Value = 0
         If rrcd4.Fields("IdValuta").Value = 1001 Then
@@ -971,7 +970,7 @@ condizione4:
             rrcd4.Fields("importoprelievi").Value = rrcd4.Fields("importodepositi").Value * -1
             rrcd4.Fields("importodepositi").Value = 0
         End If
-        On Error Resume Next
+        On Error GoTo Errori
         rrcd4.Fields("DValuta").Value = 0
         rrcd4.Fields("AValuta").Value = 0
         If rrcd4.Fields("IdValuta").Value = 1001 Then
@@ -1046,7 +1045,7 @@ condizione4:
             rrcd4.Fields("importoprelievi").Value = rrcd4.Fields("importodepositi").Value * -1
             rrcd4.Fields("importodepositi").Value = 0
         End If
-        On Error Resume Next
+        On Error GoTo Errori
         rrcd4.Fields("DValuta").Value = 0
         rrcd4.Fields("AValuta").Value = 0
         If rrcd4.Fields("IdValuta").Value = 1001 Then
@@ -1170,10 +1169,15 @@ Errori1:
 
         Exit Sub
 
-' After any error the user sees the message, and the correction still runs on whatever rows were
-' saved.
+' After any error the user sees the message, the row being added is dropped, and the correction
+' still runs once on whatever rows were saved.
 Errori:
         MsgBox(Err.Description)
+        If B_Ripreso Then Exit Sub
+        B_Ripreso = True
+        If rrcd4.State <> 0 Then
+            If rrcd4.EditMode <> 0 Then rrcd4.CancelUpdate()
+        End If
         Resume Errori1
 
     End Sub
