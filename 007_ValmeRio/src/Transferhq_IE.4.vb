@@ -73,7 +73,7 @@ Partial Friend Class Transferhq_IE
 		End If
 		' Difference = net transferred - converted amount; for example 1000.00 - 987.65 gives
 		' 12.35. When Check1 is unchecked the two amounts are equal, so the difference is 0.00.
-		DiffCambioCambiati.Text = FormatNumber(NetTransferred.Text + 0 - (CambiatiInforEuro.Text + 0), 2)
+		If IsNothing.IsNt(NetTransferred.Text) = False Then DiffCambioCambiati.Text = FormatNumber(NetTransferred.Text + 0 - (CambiatiInforEuro.Text + 0), 2)
 		With CambiatiInforEuro
 			.Select(0, Len(.Text))
 		End With
