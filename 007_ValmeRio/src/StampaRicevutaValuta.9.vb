@@ -260,7 +260,7 @@ Partial Module StampaRicevutaValuta
         ' Comparison is strict. With C_Importo = 500, withdrawals of 300 + 250 = 550 keep every
         ' row of the contact, while exactly 500 drops them all. A contact with no qualifying
         ' withdrawals has a NULL sum and is dropped.
-        sql = sql & vbCrLf & "   )>" & C_Importo
+        sql = sql & vbCrLf & "   )>" & C_Importo.ToString(System.Globalization.CultureInfo.InvariantCulture)
 
         ' Any failure of the CREATE is swallowed. The old view has already been dropped, so after
         ' an error the view may be missing.
