@@ -186,7 +186,7 @@ Partial Module GestioneBilanci
             sql = sql & vbCrLf & "partitadoppiaValuta.IdValuta,"
             sql = sql & vbCrLf & "partitadoppiaValuta.idprogettorendiconto"
 
-            sql = sql & vbCrLf & "UNION "
+            sql = sql & vbCrLf & "UNION ALL "
         End If
 
         ' Detail rows of the period, with the same column order as the opening-balance part.
@@ -332,7 +332,7 @@ Partial Module GestioneBilanci
             sql = sql & vbCrLf & "partitadoppiaValuta.idsedecompetenza,"
             sql = sql & vbCrLf & "partitadoppiaValuta.IdValuta,"
             sql = sql & vbCrLf & "partitadoppiaValuta.idprogettorendiconto"
-            sql = sql & vbCrLf & "UNION "
+            sql = sql & vbCrLf & "UNION ALL "
         End If
 
         ' Detail rows of the period, in the same column order as the opening-balance part.
