@@ -78,13 +78,13 @@ Partial Module StampeBilanci1_14
 
         sql = sql & vbCrLf & " ON contatti.IDcontatto =  P.idcontatto "
 
-        ' These are inner joins, so period rows without a matching project or office are left out.
-        sql = sql & vbCrLf & " INNER JOIN progetti "
+        ' These are left joins, so period rows without a matching project or office are kept.
+        sql = sql & vbCrLf & " LEFT JOIN progetti "
 
 
         sql = sql & vbCrLf & " ON  P.idprogettorendiconto = progetti.ID "
 
-        sql = sql & vbCrLf & " INNER JOIN elencosedi "
+        sql = sql & vbCrLf & " LEFT JOIN elencosedi "
         sql = sql & vbCrLf & " ON  P.IdSedeCompetenza = elencosedi.IdSede"
         sql = sql & vbCrLf & " LEFT JOIN valute"
 
