@@ -69,7 +69,7 @@ Partial Module StampeBilanci1_14
 
         sql &= vbCrLf & " FROM "
         sql &= vbCrLf & " gruppicoge "
-        sql &= vbCrLf & " INNER JOIN " & NomeContabilità & ""
+        sql &= vbCrLf & " INNER JOIN " & NomeContabilità & " AS P "
         sql &= vbCrLf & " ON gruppicoge.IDGruppo =  P.idgruppo "
 
         sql &= vbCrLf & " left JOIN progetti "
@@ -243,7 +243,7 @@ Partial Module StampeBilanci1_14
 
             sql = sql & vbCrLf & " FROM "
             sql = sql & vbCrLf & " gruppicoge "
-            sql = sql & vbCrLf & " INNER JOIN " & NomeContabilità
+            sql = sql & vbCrLf & " INNER JOIN " & NomeContabilità & " AS P "
             sql = sql & vbCrLf & " ON gruppicoge.IDGruppo =  P.idgruppo "
 
             sql = sql & vbCrLf & " left JOIN progetti "

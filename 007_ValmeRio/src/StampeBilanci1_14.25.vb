@@ -71,7 +71,7 @@ Partial Module StampeBilanci1_14
 
         sql = sql & vbCrLf & " FROM "
         sql = sql & vbCrLf & " gruppicoge "
-        sql = sql & vbCrLf & " INNER JOIN " & NomeContabilità
+        sql = sql & vbCrLf & " INNER JOIN " & NomeContabilità & " AS P "
 
         sql = sql & vbCrLf & " ON gruppicoge.IDGruppo =  P.idgruppo "
         sql = sql & vbCrLf & " INNER JOIN contatti"
@@ -259,7 +259,7 @@ Partial Module StampeBilanci1_14
 
             sql = sql & vbCrLf & " FROM "
             sql = sql & vbCrLf & " gruppicoge "
-            sql = sql & vbCrLf & " INNER JOIN " & NomeContabilità
+            sql = sql & vbCrLf & " INNER JOIN " & NomeContabilità & " AS P "
 
             sql = sql & vbCrLf & " ON gruppicoge.IDGruppo =  P.idgruppo "
             sql = sql & vbCrLf & " INNER JOIN contatti"
