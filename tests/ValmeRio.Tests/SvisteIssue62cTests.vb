@@ -1,0 +1,38 @@
+Imports Xunit
+
+''' <summary>
+''' Slips of issue 62 in the balance and project-analysis builders of StampeBilanci1_14.
+''' </summary>
+Public Class SvisteIssue62cTests
+    Inherits Contabilita
+    Implements IClassFixture(Of Azienda)
+
+    Public Sub New(ditta As Azienda)
+        MyBase.New(ditta)
+    End Sub
+
+    ''' <summary>The project analysis in euro (Avvia_Bilanci) takes the project's currency share,
+    ''' 25, into PQuotaVal (the UPDATE was built and then overwritten, never run).</summary>
+    <Fact>
+    Public Sub LaQuotaValutaDelProgettoEntraNellAnalisi()
+        Azienda.Sql(Ditta.Db, "update progetti set QuotaVal = 25 where id = 10000002")
+        Azienda.ModaliChiuse(
+            Sub()
+                Azienda.Chiama("StampeBilanci1_14", "CreaTabelleAnalisiProgettiEuro", 0)
+                Azienda.Sql(Ditta.Db, "insert into AnalisiProgettiEuro (IdProgetto) values (10000002)")
+                Azienda.Chiama("StampeBilanci1_14", "AggiornaTabelleAnalisiProgettiEuro", 0)
+            End Sub)
+        Assert.Equal(25D, CDec(Azienda.Sql(Ditta.Db, "select PQuotaVal from AnalisiProgettiEuro where IdProgetto = 10000002").Rows(0)(0)))
+    End Sub
+
+    ''' <summary>The covers' print with neither a posting number nor a date range (StampaCovers with
+    ''' no row chosen) builds StampaRegistrazione over all postings: the deposit of 40 is in it
+    ''' (the WHERE began with AND and the view was not created).</summary>
+    <Fact>
+    Public Sub LaStampaSenzaNumeroNeDateHaLaSuaVista()
+        Azienda.Sql(Ditta.Db, "insert into conti (IdConto, NomeConto, ContoReport, IdChiave, IdProgetto, IdGruppoCoge, idgruppi, IdMastro, IDTipoConto) values (96201, 'Conto 96201', 'B.96201', 'B.96201', 10000001, 31, 'B.96201', 2, 1)")
+        Azienda.Sql(Ditta.Db, "insert into partitadoppia (NumeroTransazione, IdSede, DataTransazione, DataReport, IdConto, IdGruppo, IdProgetto, IdProgettoRendiconto, IdValuta, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi) values (96201, 1, '20240305', '20240305', 96201, 31, 10000002, 10000002, 1001, 40, 0, 40, 0)")
+        Azienda.ModaliChiuse(Sub() Azienda.Chiama("StampeBilanci1_14", "CreaStampaSerieRegistrazionePdDataTransazione", 0.0, 0.0, False, 0.0, 0.0, 0.0, "", ""))
+        Assert.Equal(1, CInt(Azienda.Sql(Ditta.Db, "select count(*) from StampaRegistrazione where NumeroTransazione = 96201").Rows(0)(0)))
+    End Sub
+End Class
