@@ -168,7 +168,6 @@ wdl1:
         RsCom.Close()
         Me.Cursor = System.Windows.Forms.Cursors.AppStarting
         CaricaCB(DataCombo3, StringaCaricaValute(C_SedeCompetenza), "descrizione", "id")
-        CaricaCB(DataCombo3, "SELECT Valute.Id, Valute.Descrizione From Valute  ORDER BY Valute.Descrizione", "descrizione", "id")
         With DataCombo3
             'UPGRADE_WARNING: L'impostazione di DataCombo3.Text viene modificata perché probabilmente generata da una proprietà predefinita. Fare clic per ulteriori informazioni:'
             .Text = CaricaValore("valute", "descrizione", "id", C_Valuta_2)
