@@ -398,7 +398,7 @@ Uscita:
 			rrcd1.MoveFirst()
 		End If
 		
-		
+		Try
 		With rrcd1
 			.Fields("Iddate").Value = Iddate.Text
 			' Both grossTransferred and NetTransferred take the net amount, and Received takes the
@@ -442,6 +442,11 @@ Uscita:
 		rrcd1.Fields("id").Value = rrcd1.Fields("IdSede1").Value * 10000000 + rrcd1.Fields("IdAutonumber").Value
 		
 		rrcd1.Update()
+		Catch
+			If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+			Close_rrcd()
+			Throw
+		End Try
 		Close_rrcd()
 		
 	End Sub
