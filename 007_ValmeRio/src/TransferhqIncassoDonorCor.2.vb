@@ -769,9 +769,11 @@ VaiNumerotransazione:
             rrcd4.Update()
         End If
 
-' The link step is reached both after normal posting and from the error block.
+' The link step is reached both after normal posting and from the error block. A line left
+' unsaved by an error is dropped, so that Close_rrcd can close rrcd4.
 Aggtransazionicp:
         On Error Resume Next
+        rrcd4.CancelUpdate()
 
         rs22 = rrcd3
         ' Links are looked up by the first transaction number and the current location.
