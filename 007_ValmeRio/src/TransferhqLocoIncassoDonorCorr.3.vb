@@ -624,6 +624,10 @@ Errore:
         MsgBox(Err.Description)
         If B_Ripreso Then Exit Sub
         B_Ripreso = True
+        ' A row left half-built on rrcd4 is dropped, so that Close_rrcd can close it.
+        If rrcd4.State <> 0 Then
+            If rrcd4.EditMode <> 0 Then rrcd4.CancelUpdate()
+        End If
 
         Resume 28
     End Sub
