@@ -287,6 +287,7 @@ errore:
 		' An empty choice leaves the combo visible and the labels unchanged.
 		If ComboLingua.Text <> "" Then
 			ComboLingua.Visible = False
+			Id_LinguaClient = ComboLingua.Text
 			TraduciFormTransferhqLocoIncassoDonor()
 		End If
 	End Sub
@@ -313,6 +314,7 @@ errore:
 		If KeyAscii = System.Windows.Forms.Keys.Enter Or KeyAscii = System.Windows.Forms.Keys.Tab Then
 			If ComboLingua.Text <> "" Then
 				ComboLingua.Visible = False
+				Id_LinguaClient = ComboLingua.Text
 				TraduciFormTransferhqLocoIncassoDonor()
 			End If
 		End If
