@@ -73,7 +73,8 @@ Partial Class TransfersLoanHq
             SedecshLoco = Id_SedeGlobale
         End If
         ' This query only supplies an updatable keyset recordset on partitadoppia for AddNew; rows
-        ' it might return are never read.
+        ' it might return are never read. A failing row, rate lookup or link row jumps to Errore.
+        On Error GoTo Errore
         TblOutput = "select * from partitadoppia where idtransazione =0"
         rrcd4.Open(TblOutput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         'Aggiorno Prima Nota
@@ -125,9 +126,6 @@ Partial Class TransfersLoanHq
         rrcd4.Fields("idprogettorendiconto").Value = C_progetto_Crendiconto_C
         rrcd4.Fields("IdSedeCompetenza").Value = C_SedeC
         rrcd4.Fields("IdSedeAmm").Value = C_SedeAmm
-        ' From here to the end of the method every runtime error is skipped and execution goes on
-        ' with the next statement. That covers failed Updates, rate lookups and the link table;
-        ' the later On Error Resume Next lines repeat this.
         On Error Resume Next
         rrcd4.Fields("DValuta").Value = 0
         rrcd4.Fields("AValuta").Value = 0
@@ -141,6 +139,7 @@ Partial Class TransfersLoanHq
 
         rrcd4.Fields("DValuta").Value = rrcd4.Fields("importodepositi").Value * 0
         rrcd4.Fields("AValuta").Value = rrcd4.Fields("importoprelievi").Value * 0
+        On Error GoTo Errore
         ' Report amounts are the local amounts times the report rate for the row's currency,
         ' report date and project. TassoCambio stores the reciprocal, so a rate of 0.5 is stored
         ' as 2.
@@ -215,6 +214,7 @@ Partial Class TransfersLoanHq
 
         rrcd4.Fields("DValuta").Value = rrcd4.Fields("importodepositi").Value * 0
         rrcd4.Fields("AValuta").Value = rrcd4.Fields("importoprelievi").Value * 0
+        On Error GoTo Errore
         rrcd4.Fields("Darerendiconto").Value = rrcd4.Fields("importodepositi").Value *
         F_TassoRendiconto(ValutaIdeale.StringaValuta(rrcd4.Fields("IdValuta").Value),
         rrcd4.Fields("DataReport").Value, rrcd4.Fields("idprogettorendiconto").Value)
@@ -270,6 +270,7 @@ Partial Class TransfersLoanHq
 
             rrcd4.Fields("DValuta").Value = rrcd4.Fields("importodepositi").Value * 0
             rrcd4.Fields("AValuta").Value = rrcd4.Fields("importoprelievi").Value * 0
+            On Error GoTo Errore
             rrcd4.Fields("Darerendiconto").Value = rrcd4.Fields("importodepositi").Value *
             F_TassoRendiconto(ValutaIdeale.StringaValuta(rrcd4.Fields("IdValuta").Value),
             rrcd4.Fields("DataReport").Value, rrcd4.Fields("idprogettorendiconto").Value)
@@ -342,6 +343,7 @@ Partial Class TransfersLoanHq
 
         rrcd4.Fields("DValuta").Value = rrcd4.Fields("importodepositi").Value * 0
         rrcd4.Fields("AValuta").Value = rrcd4.Fields("importoprelievi").Value * 0
+        On Error GoTo Errore
         rrcd4.Fields("Darerendiconto").Value = rrcd4.Fields("importodepositi").Value *
         F_TassoRendiconto(ValutaIdeale.StringaValuta(rrcd4.Fields("IdValuta").Value),
         rrcd4.Fields("DataReport").Value, rrcd4.Fields("idprogettorendiconto").Value)
@@ -412,6 +414,7 @@ Partial Class TransfersLoanHq
 
         rrcd4.Fields("DValuta").Value = rrcd4.Fields("importodepositi").Value * 0
         rrcd4.Fields("AValuta").Value = rrcd4.Fields("importoprelievi").Value * 0
+        On Error GoTo Errore
         rrcd4.Fields("Darerendiconto").Value = rrcd4.Fields("importodepositi").Value *
         F_TassoRendiconto(ValutaIdeale.StringaValuta(rrcd4.Fields("IdValuta").Value),
         rrcd4.Fields("DataReport").Value, rrcd4.Fields("idprogettorendiconto").Value)
@@ -472,6 +475,14 @@ L0:
         EseguiSqlComm("update partitadoppia set europrelievi = 0 where europrelievi is null")
         Exit Sub
         Resume L0
+Errore:
+        ' The error is shown instead of the record number. The row being added is dropped and the
+        ' recordset closed, so the next save can open it again.
+        MsgBox(Err.Description)
+        If rrcd4.State <> 0 Then
+            If rrcd4.EditMode <> 0 Then rrcd4.CancelUpdate()
+            rrcd4.Close()
+        End If
     End Sub
 
 
