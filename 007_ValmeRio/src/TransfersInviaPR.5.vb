@@ -133,8 +133,8 @@ Partial Friend Class TransfersInviaPR
 		If Not IsNumeric(grossbirr.Text) Then
 			grossbirr.Text = "0,00"
 		End If
-		If Not IsNumeric(grossbirr.Text) Then
-			grossbirr.Text = "0,00"
+		If Not IsNumeric(NetTransferred.Text) Then
+			NetTransferred.Text = "0,00"
 		End If
 		If Not IsNumeric(Bankcharges.Text) Then
 			Bankcharges.Text = "0,00"
