@@ -200,7 +200,7 @@ Partial Friend Class TransferhqToHq
 	''' Returns True only when the transfer account already holds a positive net amount for this
 	''' transaction number and office. For example, deposits of 500 and withdrawals of 200 give 300,
 	''' which is True; equal sums give 0, which is False. It returns False on an empty or
-	''' non-numeric number, an unset office, no rows, or any error.
+	''' non-numeric number, an unset office, no rows, or an error, which is shown.
 	''' </summary>
 	Private Function ControllaCambio() As Boolean
 		ControllaCambio = False
@@ -215,8 +215,7 @@ Partial Friend Class TransferhqToHq
 		Dim t As New ADODB.Recordset
 		
 		
-		' Every error resumes at the next line, so a failed Open leaves the result False instead
-		' of raising.
+		' An error is shown and leaves the result False.
 		On Error GoTo chiudi
 		t.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 		
@@ -233,7 +232,7 @@ Partial Friend Class TransferhqToHq
 		t = Nothing
 		Exit Function
 chiudi: 
-		Resume Next
+		MsgBox(Err.Description)
 	End Function
 	
 	Private Sub ComboLingua_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ComboLingua.SelectedIndexChanged

@@ -205,8 +205,7 @@ Partial Class TransfersInviaPR
 
                 rstCambio = New ADODB.Recordset
 
-                ' Any error from here on resumes at the next statement instead of stopping the
-                ' check.
+                ' Any error from here on is shown and leaves the result False.
                 On Error GoTo ERRORPARTITADOPPIA
                 rstCambio.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
@@ -228,7 +227,7 @@ Partial Class TransfersInviaPR
         Exit Function
 
 ERRORPARTITADOPPIA:
-        Resume Next
+        MsgBox(Err.Description)
 
     End Function
     ''' <summary>

@@ -229,8 +229,7 @@ Partial Friend Class TransfersLoanHq
 
 
         Dim Rst As ADODB.Recordset = New ADODB.Recordset
-        ' Any error from here jumps to erroreapertura, which resumes at the statement after
-        ' the one that failed.
+        ' Any error from here jumps to erroreapertura, which shows it and leaves the result False.
         On Error GoTo erroreapertura
         Rst.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
@@ -250,7 +249,7 @@ Partial Friend Class TransfersLoanHq
         Exit Function
 
 erroreapertura:
-        Resume Next
+        MsgBox(Err.Description)
         Exit Function
     End Function
 
