@@ -641,7 +641,7 @@ L0:
                 ImportoP = CDec(rrcdPag!ImportoPagamentoVal)
 
                 ImportoP = Math.Round(ImportoP, 2)
-                C_val = ImportoP
+                C_val = C_val & ImportoP
 
                 C_val = Replace(C_val, ",", ".")
                 Stringa = Space(25) & "<Amt> Importo Debito : " & C_val & "</Amt>"
@@ -968,7 +968,7 @@ L0:
                     ImportoP = CDec(rrcdPag!ImportoPagamentoVal)
 
                     ImportoP = Math.Round(ImportoP, 2)
-                    C_val = ImportoP
+                    C_val = C_val & ImportoP
 
                     C_val = Replace(C_val, ",", ".")
                     Stringa = Space(25) & "<Amt> Importo Debito : " & C_val & "</Amt>"
