@@ -48,7 +48,7 @@ Module Tr_PagamentoEstero
         Stringa = Space(10) & "<MsgId>" & wStringaDistinta & "</MsgId>"
         AggiungiTesto(Stringa)
 
-        C_val = Now
+        C_val = Now.ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture)
         Stringa = Space(10) & "<CreDtTm>" & C_val & "</CreDtTm>"
         AggiungiTesto(Stringa)
         Stringa = Space(10) & "<NbOfTxs>" & NrDisposizioni & "</NbOfTxs>"
@@ -127,8 +127,7 @@ Module Tr_PagamentoEstero
         AggiungiTesto(Stringa)
 
         ' The requested execution date is built as year-month-day with dashes, so it does not
-        ' depend on the culture. The creation time above is converted with the culture's date
-        ' format.
+        ' depend on the culture, as the creation time above does not.
         C_val = Year(rrcdPag!DataPresentazione)
         C_val = C_val & "-"
         C_val = C_val & FormatIntZero(Month(rrcdPag!DataPresentazione), 2, "0")
