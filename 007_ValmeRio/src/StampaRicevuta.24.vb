@@ -82,7 +82,7 @@ Partial Module StampaRicevuta
         If Not IsNt(C_Progetto) Then
             sql = sql & vbCrLf & " And "
             sql = sql & vbCrLf & " ("
-            sql = sql & vbCrLf & " idprogettorendiconto = " & Id_Progetto
+            sql = sql & vbCrLf & " idprogettorendiconto = " & C_Progetto
             If S_Unione = True Then sql = sql & Stringa_Unione
             sql = sql & vbCrLf & " )"
         End If
