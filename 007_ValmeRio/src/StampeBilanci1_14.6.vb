@@ -262,7 +262,7 @@ Partial Module StampeBilanci1_14
         Sql = Sql & vbCrLf & "or"
         Sql = Sql & vbCrLf & "b.idconto = " & Id_contoChiusuraE()
         Sql = Sql & vbCrLf & ")))"
-        Sql = Sql & vbCrLf & "   )>" & C_Importo
+        Sql = Sql & vbCrLf & "   )>" & C_Importo.ToString(System.Globalization.CultureInfo.InvariantCulture)
 
         ' From here on, an error jumps to L0, which resumes after the failing statement. A failed
         ' CREATE VIEW still returns normally, and the old view has already been dropped.
