@@ -70,10 +70,6 @@ Partial Module StampaRicevuta
         Ssql = Ssql & vbCrLf & " and  (c.idgruppi like 'C.IV%' )"
         Ssql = Ssql & vbCrLf & ")) "
 
-        On Error GoTo Apertura
-Apertura:
-
-
         Rs.Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
 
         If Not Rs.EOF Then
@@ -295,7 +291,6 @@ errore:
         End If
 
         On Error GoTo Errore
-Errore:
 
         Rs.Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
 
@@ -307,6 +302,12 @@ Errore:
 
         Rs.Close()
         Rs = Nothing
+        Exit Function
+Errore:
+
+        MsgBox(Err.Description)
+
+        If Rs.State = ADODB.ObjectStateEnum.adStateOpen Then Rs.Close()
 
     End Function
     ''' <summary>
@@ -440,10 +441,7 @@ Errore:
         ' This filters one year only, not all years up to Anno as the ledger totals do.
         If Not IsNothing.IsNt(Anno) Then Ssql = Ssql & "  and anno = " & Anno
 
-        On Error Resume Next
         On Error GoTo ErroreApporto
-ErroreApporto:
-
 
         Rs.Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
 
@@ -455,6 +453,12 @@ ErroreApporto:
 
         Rs.Close()
         Rs = Nothing
+        Exit Function
+ErroreApporto:
+
+        MsgBox(Err.Description)
+
+        If Rs.State = ADODB.ObjectStateEnum.adStateOpen Then Rs.Close()
 
     End Function
     ''' <summary>
