@@ -415,15 +415,16 @@ Errore:
     Function F_CreditiAnno(ByRef C_Progetto As Double, Optional ByRef Anno As Integer = 0) As Double
         F_CreditiAnno = 0
         If IsNt(C_Progetto) Then Exit Function
+        If IsNt(NomeContabilità) = True Then NomeContabilità = "Partitadoppia"
         With rc
             Ssql = "SELECT "
             ' When the lowercased company name matches this pattern, only debits are summed and
             ' credits on the account are ignored. For example, Dare 500 and Avere 200 give 500
             ' here and 300 in the other branch.
             If LCase(Nome_Azienda) Like "*evdarex*" Then
-                Ssql = Ssql & vbCrLf & " SUM(DareRendiconto) as Totale from partitadoppia M"
+                Ssql = Ssql & vbCrLf & " SUM(DareRendiconto) as Totale from " & NomeContabilità & " M"
             Else
-                Ssql = Ssql & vbCrLf & " SUM(DareRendiconto-AvereRendiconto) as Totale from partitadoppia M"
+                Ssql = Ssql & vbCrLf & " SUM(DareRendiconto-AvereRendiconto) as Totale from " & NomeContabilità & " M"
             End If
             Ssql = Ssql & vbCrLf & " WHERE  "
             Ssql = Ssql & " m.idconto= " & Id_CreditiProgettiRealizzati()
