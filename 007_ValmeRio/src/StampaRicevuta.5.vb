@@ -10,13 +10,14 @@ Partial Module StampaRicevuta
 
         ' An empty project id returns 0 without opening a query.
         If IsNothing.IsNt(C_Progetto) Then Exit Function
+        If IsNothing.IsNt(NomeContabilità) Then NomeContabilità = "Partitadoppia"
 
         With rc
             Ssql = "SELECT "
             ' The cost functions filter on idprogetto with Stringa_UnioneP. The income and fund
             ' functions filter on idprogettorendiconto with Stringa_Unione. Keep each column with
             ' its own string when copying a query.
-            Ssql = Ssql & vbCrLf & " SUM(DareRendiconto-AvereRendiconto) as Totale from partitadoppia M"
+            Ssql = Ssql & vbCrLf & " SUM(DareRendiconto-AvereRendiconto) as Totale from " & NomeContabilità & " M"
             Ssql = Ssql & vbCrLf & " WHERE  "
 
             ' Whatever Stringa_UnioneP appends stays inside these parentheses. It is combined with
@@ -37,8 +38,7 @@ Partial Module StampaRicevuta
             ' reused under another idsede is not affected.
             Ssql = Ssql & vbCrLf & " (NOT EXISTS"
             Ssql = Ssql & vbCrLf & " (SELECT    Z.idconto"
-            ' The subquery reads NomeContabilità while the outer query reads partitadoppia. The
-            ' match works only if both carry the same numerotransazione and idsede values.
+            ' Both the outer query and the subquery read NomeContabilità.
             Ssql = Ssql & " FROM          " & NomeContabilità & " AS Z"
             Ssql = Ssql & vbCrLf & " WHERE      (Z.numerotransazione = M.numerotransazione AND Z.idsede = M.idsede) AND ("
             Ssql = Ssql & " Z.idconto = " & Id_contoChiusuraE()
@@ -72,10 +72,11 @@ Partial Module StampaRicevuta
         F_SpesoSinoAnno = 0
 
         If IsNothing.IsNt(C_Progetto) Then Exit Function
+        If IsNothing.IsNt(NomeContabilità) Then NomeContabilità = "Partitadoppia"
 
         With rc
             Ssql = "SELECT "
-            Ssql = Ssql & vbCrLf & " SUM(DareRendiconto-AvereRendiconto) as Totale from partitadoppia M"
+            Ssql = Ssql & vbCrLf & " SUM(DareRendiconto-AvereRendiconto) as Totale from " & NomeContabilità & " M"
             Ssql = Ssql & vbCrLf & " WHERE  "
 
             Ssql = Ssql & vbCrLf & " ("
@@ -120,10 +121,11 @@ Partial Module StampaRicevuta
         F_OneriPrima = 0
 
         If IsNothing.IsNt(C_Progetto) Then Exit Function
+        If IsNothing.IsNt(NomeContabilità) Then NomeContabilità = "Partitadoppia"
 
         With rc
             Ssql = "SELECT "
-            Ssql = Ssql & vbCrLf & " SUM(DareRendiconto-AvereRendiconto) as Totale from partitadoppia M"
+            Ssql = Ssql & vbCrLf & " SUM(DareRendiconto-AvereRendiconto) as Totale from " & NomeContabilità & " M"
             Ssql = Ssql & vbCrLf & " WHERE  "
 
             Ssql = Ssql & vbCrLf & " ("
@@ -166,11 +168,12 @@ Partial Module StampaRicevuta
         F_ProventiOngValorizzati = 0
 
         If IsNothing.IsNt(C_Progetto) Then Exit Function
+        If IsNothing.IsNt(NomeContabilità) Then NomeContabilità = "Partitadoppia"
 
         With rc
 
             Ssql = "SELECT "
-            Ssql = Ssql & vbCrLf & " SUM( AvereRendiconto-DareRendiconto) as Totale from partitadoppia M"
+            Ssql = Ssql & vbCrLf & " SUM( AvereRendiconto-DareRendiconto) as Totale from " & NomeContabilità & " M"
             Ssql = Ssql & vbCrLf & " WHERE  "
 
 
@@ -214,11 +217,12 @@ Partial Module StampaRicevuta
         F_ProventiAltri = 0
 
         If IsNothing.IsNt(C_Progetto) Then Exit Function
+        If IsNothing.IsNt(NomeContabilità) Then NomeContabilità = "Partitadoppia"
 
         With rc
 
             Ssql = "SELECT "
-            Ssql = Ssql & vbCrLf & " SUM( AvereRendiconto-DareRendiconto) as Totale from partitadoppia M"
+            Ssql = Ssql & vbCrLf & " SUM( AvereRendiconto-DareRendiconto) as Totale from " & NomeContabilità & " M"
             Ssql = Ssql & vbCrLf & " WHERE  "
 
 
@@ -264,10 +268,11 @@ Partial Module StampaRicevuta
         F_ProventiAnno = 0
 
         If IsNothing.IsNt(C_Progetto) Then Exit Function
+        If IsNothing.IsNt(NomeContabilità) Then NomeContabilità = "Partitadoppia"
 
         With rc
             Ssql = "SELECT "
-            Ssql = Ssql & vbCrLf & " SUM( AvereRendiconto-DareRendiconto) as Totale from partitadoppia M"
+            Ssql = Ssql & vbCrLf & " SUM( AvereRendiconto-DareRendiconto) as Totale from " & NomeContabilità & " M"
             Ssql = Ssql & vbCrLf & " inner join conti C on C.idconto= m.idconto"
             Ssql = Ssql & vbCrLf & " WHERE  "
 
@@ -309,10 +314,11 @@ Partial Module StampaRicevuta
         F_AltriProventi = 0
 
         If IsNothing.IsNt(C_Progetto) Then Exit Function
+        If IsNothing.IsNt(NomeContabilità) Then NomeContabilità = "Partitadoppia"
 
         With rc
             Ssql = "SELECT "
-            Ssql = Ssql & vbCrLf & " SUM( AvereRendiconto-DareRendiconto) as Totale from partitadoppia M"
+            Ssql = Ssql & vbCrLf & " SUM( AvereRendiconto-DareRendiconto) as Totale from " & NomeContabilità & " M"
             Ssql = Ssql & vbCrLf & "  inner join conti C on c.idconto = M.idconto"
             Ssql = Ssql & vbCrLf & " WHERE  "
 
@@ -365,10 +371,11 @@ Partial Module StampaRicevuta
         F_ProventiCParte = 0
 
         If IsNothing.IsNt(C_Progetto) Then Exit Function
+        If IsNothing.IsNt(NomeContabilità) Then NomeContabilità = "Partitadoppia"
 
         With rc
             Ssql = "SELECT "
-            Ssql = Ssql & vbCrLf & " SUM( AvereRendiconto-DareRendiconto) as Totale from partitadoppia M"
+            Ssql = Ssql & vbCrLf & " SUM( AvereRendiconto-DareRendiconto) as Totale from " & NomeContabilità & " M"
             Ssql = Ssql & vbCrLf & " WHERE  "
 
             Ssql = Ssql & " (idconto= " & Id_ContoProventiCParte() & ")"
@@ -413,10 +420,11 @@ Partial Module StampaRicevuta
         F_IncrementoFondoCParte = 0
 
         If IsNothing.IsNt(C_Progetto) Then Exit Function
+        If IsNothing.IsNt(NomeContabilità) Then NomeContabilità = "Partitadoppia"
 
         With rc
             Ssql = "SELECT "
-            Ssql = Ssql & vbCrLf & " SUM( AvereRendiconto-DareRendiconto) as Totale from partitadoppia M"
+            Ssql = Ssql & vbCrLf & " SUM( AvereRendiconto-DareRendiconto) as Totale from " & NomeContabilità & " M"
             Ssql = Ssql & vbCrLf & " WHERE  "
 
             Ssql = Ssql & " (idconto= " & Id_PatrApportoCParte() & ")"
@@ -461,10 +469,11 @@ Partial Module StampaRicevuta
         F_FondoCParte = 0
 
         If IsNothing.IsNt(C_Progetto) Then Exit Function
+        If IsNothing.IsNt(NomeContabilità) Then NomeContabilità = "Partitadoppia"
 
         With rc
             Ssql = "SELECT "
-            Ssql = Ssql & vbCrLf & " SUM( AvereRendiconto-DareRendiconto) as Totale from partitadoppia M"
+            Ssql = Ssql & vbCrLf & " SUM( AvereRendiconto-DareRendiconto) as Totale from " & NomeContabilità & " M"
             Ssql = Ssql & vbCrLf & " WHERE  "
 
             Ssql = Ssql & " (idconto= " & Id_PatrApportoCParte() & ")"
@@ -507,10 +516,11 @@ Partial Module StampaRicevuta
         F_FondoONG = 0
 
         If IsNothing.IsNt(C_Progetto) Then Exit Function
+        If IsNothing.IsNt(NomeContabilità) Then NomeContabilità = "Partitadoppia"
 
         With rc
             Ssql = "SELECT "
-            Ssql = Ssql & vbCrLf & " SUM( AvereRendiconto-DareRendiconto) as Totale from partitadoppia M"
+            Ssql = Ssql & vbCrLf & " SUM( AvereRendiconto-DareRendiconto) as Totale from " & NomeContabilità & " M"
             Ssql = Ssql & vbCrLf & " WHERE  "
 
             Ssql = Ssql & " (idconto= " & Id_PatrApportoONG() & " or idconto = " & Id_PatrApportoPrivati() & ")"
