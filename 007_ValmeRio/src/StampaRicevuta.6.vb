@@ -9,6 +9,7 @@ Partial Module StampaRicevuta
 
         F_FondoAltri = 0
         If IsNt(C_Progetto) = True Then Exit Function
+        If IsNt(NomeContabilità) = True Then NomeContabilità = "Partitadoppia"
 
 
         With rc
@@ -20,7 +21,7 @@ Partial Module StampaRicevuta
             Ssql = "SELECT "
             ' Credit minus debit, so contributions come out positive: credits of 500 and debits of
             ' 200 give 300.
-            Ssql = Ssql & vbCrLf & " SUM( AvereRendiconto-DareRendiconto) as Totale from partitadoppia M"
+            Ssql = Ssql & vbCrLf & " SUM( AvereRendiconto-DareRendiconto) as Totale from " & NomeContabilità & " M"
             Ssql = Ssql & vbCrLf & " WHERE  "
             Ssql = Ssql & " (idconto= " & Id_PatrApportoTerzi() & ")"
             Ssql = Ssql & vbCrLf & " and "
@@ -74,12 +75,13 @@ Partial Module StampaRicevuta
 
         F_IncrementoFondoOng = 0
         If IsNt(C_Progetto) = True Then Exit Function
+        If IsNt(NomeContabilità) = True Then NomeContabilità = "Partitadoppia"
 
 
         With rc
 
             Ssql = "SELECT "
-            Ssql = Ssql & vbCrLf & " SUM( AvereRendiconto-DareRendiconto) as Totale from partitadoppia M"
+            Ssql = Ssql & vbCrLf & " SUM( AvereRendiconto-DareRendiconto) as Totale from " & NomeContabilità & " M"
             Ssql = Ssql & vbCrLf & " WHERE  "
             Ssql = Ssql & " (idconto= " & Id_PatrApportoONG() & " or idconto = " & Id_PatrApportoPrivati() & ")"
             Ssql = Ssql & vbCrLf & " and "
@@ -122,6 +124,7 @@ Partial Module StampaRicevuta
 
         F_IncrementoFondoAltri = 0
         If IsNt(C_Progetto) = True Then Exit Function
+        If IsNt(NomeContabilità) = True Then NomeContabilità = "Partitadoppia"
 
 
         With rc
@@ -131,7 +134,7 @@ Partial Module StampaRicevuta
             '-----------------------------------------------------------------------------
 
             Ssql = "SELECT "
-            Ssql = Ssql & vbCrLf & " SUM( AvereRendiconto-DareRendiconto) as Totale from partitadoppia M"
+            Ssql = Ssql & vbCrLf & " SUM( AvereRendiconto-DareRendiconto) as Totale from " & NomeContabilità & " M"
             Ssql = Ssql & vbCrLf & " WHERE  "
             Ssql = Ssql & " (idconto= " & Id_PatrApportoTerzi() & ")"
             Ssql = Ssql & vbCrLf & " and "
@@ -175,12 +178,13 @@ Partial Module StampaRicevuta
 
         F_CreditiProgettiRealizzati = 0
         If IsNt(C_Progetto) = True Then Exit Function
+        If IsNt(NomeContabilità) = True Then NomeContabilità = "Partitadoppia"
 
 
         With rc
 
             Ssql = "SELECT "
-            Ssql = Ssql & vbCrLf & " SUM( AvereRendiconto-DareRendiconto) as Totale from partitadoppia M"
+            Ssql = Ssql & vbCrLf & " SUM( AvereRendiconto-DareRendiconto) as Totale from " & NomeContabilità & " M"
             Ssql = Ssql & vbCrLf & " WHERE  "
             Ssql = Ssql & " (idconto= " & Id_CreditiProgettiRealizzati() & ")"
             Ssql = Ssql & vbCrLf & " and "
@@ -227,6 +231,7 @@ Partial Module StampaRicevuta
 
         F_SpesoForfait = 0
         If IsNt(C_Progetto) = True Then Exit Function
+        If IsNt(NomeContabilità) = True Then NomeContabilità = "Partitadoppia"
 
 
         With rc
@@ -237,7 +242,7 @@ Partial Module StampaRicevuta
 
             Ssql = "SELECT "
             ' Debit minus credit, so spending comes out positive.
-            Ssql = Ssql & vbCrLf & " SUM( DareRendiconto-AvereRendiconto) as Totale from partitadoppia M"
+            Ssql = Ssql & vbCrLf & " SUM( DareRendiconto-AvereRendiconto) as Totale from " & NomeContabilità & " M"
 
             ' The inner join keeps only accounts listed in ContiForfait. Any other account
             ' contributes nothing.
