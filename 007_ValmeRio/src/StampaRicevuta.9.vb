@@ -93,6 +93,7 @@ Errore:
     Public Function F_ApportiMese(ByRef C_Progetto As Double, ByRef C_Sede As Double, ByRef C_Valuta As Double, ByRef Mese As Integer, ByRef Anno As Integer) As Double
         F_ApportiMese = 0
         If IsNothing.IsNt(C_Progetto) Then Exit Function
+        If IsNothing.IsNt(NomeContabilità) Then NomeContabilità = "Partitadoppia"
 
 
         Dim Rs As ADODB.Recordset = rc
@@ -107,7 +108,7 @@ Errore:
 
 
         Ssql = Ssql & vbCrLf & " From"
-        Ssql = Ssql & vbCrLf & " partitadoppia AS P "
+        Ssql = Ssql & vbCrLf & " " & NomeContabilità & " AS P "
 
         Ssql = Ssql & vbCrLf & " WHERE     "
         Ssql = Ssql & vbCrLf & " ("
