@@ -76,7 +76,6 @@ Partial Module StampaRicevuta
             KsSql = KsSql & vbCrLf & "  )     "
 
             On Error GoTo L0
-L0:
             .Open(KsSql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
             If Not .EOF Then
                 If Not IsNothing.IsNt(.Fields!Totale.Value) Then
@@ -85,6 +84,10 @@ L0:
             End If
             .Close()
         End With
+        Exit Function
+L0:
+        MsgBox(Err.Description)
+        Resume Next
     End Function
     ''' <summary>
     ''' Net debit for one year only (year = Anno, not cumulative), for rows whose own contact has
@@ -127,7 +130,6 @@ L0:
             Ssql = Ssql & vbCrLf & "  )     "
 
             On Error GoTo L0
-L0:
             .Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
             If Not .EOF Then
                 If Not IsNothing.IsNt(.Fields!Totale.Value) Then
@@ -137,6 +139,7 @@ L0:
             .Close()
         End With
         Exit Function
+L0:
         MsgBox(Err.Description)
         Resume Next
     End Function
@@ -236,7 +239,6 @@ L1:
 
             On Error Resume Next
             On Error GoTo L0
-L0:
             .Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
             If Not .EOF Then
                 If Not IsNothing.IsNt(.Fields!Totale.Value) Then
@@ -245,6 +247,10 @@ L0:
             End If
             .Close()
         End With
+        Exit Function
+L0:
+        MsgBox(Err.Description)
+        Resume Next
     End Function
     ''' <summary>
     ''' Net debit of allocation rows joined to their ledger line by transaction number and site, for
@@ -303,7 +309,6 @@ L0:
             End If
 
             On Error GoTo L0
-L0:
             .Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
             If Not .EOF Then
                 If Not IsNothing.IsNt(.Fields!Totale.Value) Then
@@ -312,6 +317,10 @@ L0:
             End If
             .Close()
         End With
+        Exit Function
+L0:
+        MsgBox(Err.Description)
+        Resume Next
     End Function
     ''' <summary>
     ''' Sums a prepared allocation source and filters on its anno column, not on a transaction date.
@@ -333,7 +342,6 @@ L0:
                 Ssql = Ssql & "  and anno = " & Anno
             End If
             On Error GoTo L0
-L0:
             .Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
             If Not .EOF Then
                 If Not IsNothing.IsNt(.Fields!Totale.Value) Then
@@ -342,6 +350,10 @@ L0:
             End If
             .Close()
         End With
+        Exit Function
+L0:
+        MsgBox(Err.Description)
+        Resume Next
     End Function
     ''' <summary>
     ''' Credits minus debits on the transfers account, so a row with Avere 500 and Dare 0 adds 500.
