@@ -111,7 +111,6 @@ Partial Module StampaRicevuta
 
         On Error Resume Next
         On Error GoTo AncoraP
-AncoraP:
 
         ' The shared rc is set back to the value saved before the query was built, then opened and
         ' closed here.
@@ -130,6 +129,10 @@ AncoraP:
             End If
             .Close()
         End With
+        Exit Function
+AncoraP:
+        MsgBox(Err.Description)
+        Resume Next
 
 
     End Function
@@ -176,7 +179,6 @@ AncoraP:
 
         On Error Resume Next
         On Error GoTo AncoraP
-AncoraP:
         rc = Recordset
         With rc
             .Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
@@ -190,6 +192,10 @@ AncoraP:
             End If
             .Close()
         End With
+        Exit Function
+AncoraP:
+        MsgBox(Err.Description)
+        Resume Next
 
     End Function
 
@@ -322,7 +328,6 @@ Exception_Handler:
 
         On Error Resume Next
         On Error GoTo AncoraP
-AncoraP:
 
 
         rc = Recordset
@@ -337,6 +342,10 @@ AncoraP:
             End If
             .Close()
         End With
+        Exit Function
+AncoraP:
+        MsgBox(Err.Description)
+        Resume Next
 
 
     End Function
