@@ -70,10 +70,6 @@ Partial Module StampaRicevuta
         Ssql = Ssql & vbCrLf & " and  (c.idgruppi like 'C.IV%' )"
         Ssql = Ssql & vbCrLf & ")) "
 
-        On Error GoTo Apertura
-Apertura:
-
-
         Rs.Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
 
         If Not Rs.EOF Then
@@ -97,6 +93,7 @@ Errore:
     Public Function F_ApportiMese(ByRef C_Progetto As Double, ByRef C_Sede As Double, ByRef C_Valuta As Double, ByRef Mese As Integer, ByRef Anno As Integer) As Double
         F_ApportiMese = 0
         If IsNothing.IsNt(C_Progetto) Then Exit Function
+        If IsNothing.IsNt(NomeContabilità) Then NomeContabilità = "Partitadoppia"
 
 
         Dim Rs As ADODB.Recordset = rc
@@ -111,7 +108,7 @@ Errore:
 
 
         Ssql = Ssql & vbCrLf & " From"
-        Ssql = Ssql & vbCrLf & " partitadoppia AS P "
+        Ssql = Ssql & vbCrLf & " " & NomeContabilità & " AS P "
 
         Ssql = Ssql & vbCrLf & " WHERE     "
         Ssql = Ssql & vbCrLf & " ("
@@ -147,7 +144,7 @@ Errore:
         Ssql = Ssql & vbCrLf & "  or"
         Ssql = Ssql & vbCrLf & "  b.idconto = " & Id_contoChiusuraE()
         Ssql = Ssql & vbCrLf & "  or"
-        Ssql = Ssql & vbCrLf & "  b.idconto = " & Id_contoChiusuraE()
+        Ssql = Ssql & vbCrLf & "  b.idconto = " & Id_contoChiusuraP()
         Ssql = Ssql & vbCrLf & " )))  "
         On Error GoTo errore
         Rs.Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
@@ -245,7 +242,8 @@ errore:
 
         MsgBox(Err.Description)
 
-        Resume Next
+        If Rs.State = ADODB.ObjectStateEnum.adStateOpen Then Rs.Close()
+        Exit Function
 
 
     End Function
@@ -294,7 +292,6 @@ errore:
         End If
 
         On Error GoTo Errore
-Errore:
 
         Rs.Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
 
@@ -306,6 +303,12 @@ Errore:
 
         Rs.Close()
         Rs = Nothing
+        Exit Function
+Errore:
+
+        MsgBox(Err.Description)
+
+        If Rs.State = ADODB.ObjectStateEnum.adStateOpen Then Rs.Close()
 
     End Function
     ''' <summary>
@@ -439,10 +442,7 @@ Errore:
         ' This filters one year only, not all years up to Anno as the ledger totals do.
         If Not IsNothing.IsNt(Anno) Then Ssql = Ssql & "  and anno = " & Anno
 
-        On Error Resume Next
         On Error GoTo ErroreApporto
-ErroreApporto:
-
 
         Rs.Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
 
@@ -454,6 +454,12 @@ ErroreApporto:
 
         Rs.Close()
         Rs = Nothing
+        Exit Function
+ErroreApporto:
+
+        MsgBox(Err.Description)
+
+        If Rs.State = ADODB.ObjectStateEnum.adStateOpen Then Rs.Close()
 
     End Function
     ''' <summary>

@@ -71,20 +71,20 @@ Partial Module StampeBilanci1_14
 
         sql = sql & vbCrLf & " FROM "
         sql = sql & vbCrLf & " gruppicoge "
-        sql = sql & vbCrLf & " INNER JOIN " & NomeContabilità
+        sql = sql & vbCrLf & " INNER JOIN " & NomeContabilità & " AS P "
 
         sql = sql & vbCrLf & " ON gruppicoge.IDGruppo =  P.idgruppo "
         sql = sql & vbCrLf & " INNER JOIN contatti"
 
         sql = sql & vbCrLf & " ON contatti.IDcontatto =  P.idcontatto "
 
-        ' These are inner joins, so period rows without a matching project or office are left out.
-        sql = sql & vbCrLf & " INNER JOIN progetti "
+        ' These are left joins, so period rows without a matching project or office are kept.
+        sql = sql & vbCrLf & " LEFT JOIN progetti "
 
 
         sql = sql & vbCrLf & " ON  P.idprogettorendiconto = progetti.ID "
 
-        sql = sql & vbCrLf & " INNER JOIN elencosedi "
+        sql = sql & vbCrLf & " LEFT JOIN elencosedi "
         sql = sql & vbCrLf & " ON  P.IdSedeCompetenza = elencosedi.IdSede"
         sql = sql & vbCrLf & " LEFT JOIN valute"
 
@@ -259,7 +259,7 @@ Partial Module StampeBilanci1_14
 
             sql = sql & vbCrLf & " FROM "
             sql = sql & vbCrLf & " gruppicoge "
-            sql = sql & vbCrLf & " INNER JOIN " & NomeContabilità
+            sql = sql & vbCrLf & " INNER JOIN " & NomeContabilità & " AS P "
 
             sql = sql & vbCrLf & " ON gruppicoge.IDGruppo =  P.idgruppo "
             sql = sql & vbCrLf & " INNER JOIN contatti"

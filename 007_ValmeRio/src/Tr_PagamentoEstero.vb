@@ -48,7 +48,7 @@ Module Tr_PagamentoEstero
         Stringa = Space(10) & "<MsgId>" & wStringaDistinta & "</MsgId>"
         AggiungiTesto(Stringa)
 
-        C_val = Now
+        C_val = Now.ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture)
         Stringa = Space(10) & "<CreDtTm>" & C_val & "</CreDtTm>"
         AggiungiTesto(Stringa)
         Stringa = Space(10) & "<NbOfTxs>" & NrDisposizioni & "</NbOfTxs>"
@@ -127,8 +127,7 @@ Module Tr_PagamentoEstero
         AggiungiTesto(Stringa)
 
         ' The requested execution date is built as year-month-day with dashes, so it does not
-        ' depend on the culture. The creation time above is converted with the culture's date
-        ' format.
+        ' depend on the culture, as the creation time above does not.
         C_val = Year(rrcdPag!DataPresentazione)
         C_val = C_val & "-"
         C_val = C_val & FormatIntZero(Month(rrcdPag!DataPresentazione), 2, "0")
@@ -483,7 +482,7 @@ L0:
             End If
             .Close()
         End With
-        wCodStato = Trim(wCodStato)
+        wCodStato = Left(Trim(wCodStato), 2)
 
         Stringa = Space(25) & "<Ctry>" & TestoXml(wCodStato) & "</Ctry>"
         AggiungiTesto(Stringa)
@@ -721,6 +720,7 @@ L0:
 
         ' The remittance text takes the first of these that is present: invoice number with date,
         ' then notes, then invoice date alone.
+        wString = "<Ustrd>"
         If Not IsNothing.IsNt(rrcdPag!MaxNumFatt) Then
             wString = "<Ustrd>Pagamento fattura " & Trim(rrcdPag!MaxNumFatt) & " Data F." & rrcdPag!MaxDataFatt
         ElseIf Not IsNothing.IsNt(rrcdPag!Note) Then
@@ -1059,8 +1059,8 @@ L0:
 
                     Dim w_importo As Decimal
                     w_importo = rrcdPag!ImportoPagamentoVal
-                    C_val = Math.Round(w_importo, 2)
-                    wString = w_importo
+                    w_importo = Math.Round(w_importo, 2)
+                    wString = wString & w_importo
                     wString = Replace(wString, ",", ".")
                     Stringa = Space(25) & "<Amt> Importo Debito : " & wString & "</Amt>"
                     AggiungiTesto(Stringa)

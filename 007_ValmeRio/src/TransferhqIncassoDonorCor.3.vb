@@ -168,7 +168,6 @@ wdl1:
         RsCom.Close()
         Me.Cursor = System.Windows.Forms.Cursors.AppStarting
         CaricaCB(DataCombo3, StringaCaricaValute(C_SedeCompetenza), "descrizione", "id")
-        CaricaCB(DataCombo3, "SELECT Valute.Id, Valute.Descrizione From Valute  ORDER BY Valute.Descrizione", "descrizione", "id")
         With DataCombo3
             'UPGRADE_WARNING: L'impostazione di DataCombo3.Text viene modificata perché probabilmente generata da una proprietà predefinita. Fare clic per ulteriori informazioni:'
             .Text = CaricaValore("valute", "descrizione", "id", C_Valuta_2)
@@ -391,10 +390,11 @@ wdl1:
             Me.Close()
             Exit Sub
 errore:
+            Me.Cursor = System.Windows.Forms.Cursors.Default
             MsgBox(Err.Description)
-            ' After the message, execution resumes at the line after the one that failed, so the
-            ' remaining reset steps still run and the form closes.
-            Resume Next
+            ' After the message, the sub exits without the reset steps, and the form stays open
+            ' with the entered data.
+            Exit Sub
 
         End If
     End Sub

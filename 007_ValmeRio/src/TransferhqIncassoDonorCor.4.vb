@@ -110,10 +110,10 @@ Inherits System.Windows.Forms.Form
 				C_SedeAmm = C_SedeCompetenza
 				ComboSedeAmm.Text = CaricaValore("elencosedi", "città", "idsede", C_SedeAmm)
 			End If
+			ComboSede.Text = CaricaValore("elencosedi", "città", "idsede", C_SedeCompetenza)
 		End If
 		
 		
-		ComboSede.Text = CaricaValore("elencosedi", "città", "idsede", C_SedeCompetenza)
 		' A preset project opens the form in project mode; otherwise an existing transfer is
 		' shown, or the fields start at zero.
 		If Not IsNt(Id_Progetto) Then
@@ -268,9 +268,9 @@ Inherits System.Windows.Forms.Form
 					Iddate.Text = Val_Data
 					DcProgetto.Focus()
 				End If
+				DcProgetto.Focus()
 			End If
 			
-			DcProgetto.Focus()
 		End If
 Uscita: 
 		eventArgs.KeyChar = Chr(KeyAscii)
@@ -398,7 +398,7 @@ Uscita:
 			rrcd1.MoveFirst()
 		End If
 		
-		
+		Try
 		With rrcd1
 			.Fields("Iddate").Value = Iddate.Text
 			' Both grossTransferred and NetTransferred take the net amount, and Received takes the
@@ -442,6 +442,11 @@ Uscita:
 		rrcd1.Fields("id").Value = rrcd1.Fields("IdSede1").Value * 10000000 + rrcd1.Fields("IdAutonumber").Value
 		
 		rrcd1.Update()
+		Catch
+			If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+			Close_rrcd()
+			Throw
+		End Try
 		Close_rrcd()
 		
 	End Sub

@@ -191,6 +191,10 @@ Partial Friend Class TransferhqLocoIncassoDonor
 		If IsNt(C_ProgettoRendiconto) Then
 			Exit Sub
 		End If
+		If Not IsDate(Iddate.Text) Then
+			Iddate.Focus()
+			Exit Sub
+		End If
 		
 		If Not ControllaDate(CDate(Iddate.Text), CDate(Iddate.Text), C_ProgettoRendiconto, Id_SedeGlobale) Then
 			Call MsgBox(S_WrongDate, MsgBoxStyle.Critical)
@@ -444,6 +448,12 @@ Partial Friend Class TransferhqLocoIncassoDonor
 		' Id_Progetto, TblInput3 and N_Badge are set before these two calls, which run in this
 		' order. They read shared values rather than arguments.
 		Call Aggiorna_LggIncassoInLoco()
+		' A posting that failed (ErrIncasso) leaves the transfer number empty: nothing else is saved
+		' and the entry stays on the form.
+		If IsNt(Numerotransazione.Text) Then
+			Me.Cursor = System.Windows.Forms.Cursors.Default
+			Exit Sub
+		End If
 		
 		Call SalvataggioIncassoInLoco()
 		
