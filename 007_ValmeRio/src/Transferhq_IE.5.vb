@@ -149,6 +149,12 @@ Partial Friend Class Transferhq_IE
             DataCombo3.Focus()
             Exit Sub
         End If
+        ' The received-transfer postings divide by the converted amount, ticked or not.
+        If Not IsNumeric(CambiatiInforEuro.Text) Then
+            MsgBox(S_NonCompleto, MsgBoxStyle.OkOnly)
+            CambiatiInforEuro.Focus()
+            Exit Sub
+        End If
         Me.Cursor = System.Windows.Forms.Cursors.AppStarting
 
         ' With Check3 ticked the signs are reversed before any posting is written, so everything
@@ -162,7 +168,7 @@ Partial Friend Class Transferhq_IE
         ' Check1 adds an exchange-difference posting only when net transferred minus the converted
         ' amount is not zero. The "+ 0" turns the text boxes into numbers, so 1000,00 and 980,00
         ' give 20 and the posting is made. Equal values skip it.
-        If Check1.CheckState = System.Windows.Forms.CheckState.Checked And Not IsNothing.IsNt(NetTransferred.Text + 0 - (CambiatiInforEuro.Text + 0)) Then
+        If Check1.CheckState = System.Windows.Forms.CheckState.Checked AndAlso Not IsNothing.IsNt(NetTransferred.Text + 0 - (CambiatiInforEuro.Text + 0)) Then
 
             Aggiorna_LggDiffCambiTransfers()
 
@@ -352,14 +358,20 @@ Partial Friend Class Transferhq_IE
         Dim si As Double
 
         If Not IsNothing.IsNt(Numerotransazione.Text) And Not IsNothing.IsNt(Sede_Passaggio) Then
-            ' Errors while removing the postings are passed over, so the Transfershq row below is
-            ' still deleted.
+            ' CancellaPn shows its own refusals and passes over its own errors, so the postings
+            ' are looked up again: while any is left, the Transfershq row below is kept.
             On Error Resume Next
 
 
             Tr = CDbl(Numerotransazione.Text)
             si = Sede_Passaggio
             CancellaPn(Tr, si)
+            Dim Rimaste As New ADODB.Command
+            Rimaste.ActiveConnection = cn
+            Rimaste.CommandText = "select count(*) from partitadoppia where numerotransazione = ? and idsede = ?"
+            Rimaste.Parameters.Append(Rimaste.CreateParameter("tr", ADODB.DataTypeEnum.adDouble, ADODB.ParameterDirectionEnum.adParamInput, , Tr))
+            Rimaste.Parameters.Append(Rimaste.CreateParameter("si", ADODB.DataTypeEnum.adDouble, ADODB.ParameterDirectionEnum.adParamInput, , si))
+            If Rimaste.Execute().Fields(0).Value <> 0 Then Exit Sub
 
 
         End If
