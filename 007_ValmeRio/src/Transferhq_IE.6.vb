@@ -142,8 +142,8 @@ Partial Friend Class Transferhq_IE
             sql = sql & vbCrLf & " and idsede = " & Sede_Passaggio
             rrcd0.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
             If rrcd0.EOF = False Then
-                IdDataBilancio.Text = rrcd0.Fields("dataTransazione").Value
-                Iddate.Text = rrcd0.Fields("DataReport").Value
+                IdDataBilancio.Text = rrcd0.Fields("dataTransazione").Value & ""
+                Iddate.Text = rrcd0.Fields("DataReport").Value & ""
                 C_progetto_Crendiconto_C = rrcd0.Fields("idprogettorendiconto").Value
             End If
             rrcd0.Close()
@@ -340,7 +340,7 @@ Partial Friend Class Transferhq_IE
 
     Private Sub Received_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles received.Enter
         If IsNumeric(grossbirr.Text) = False Then grossbirr.Text = "0,00"
-        If IsNumeric(grossbirr.Text) = False Then grossbirr.Text = "0,00"
+        If IsNumeric(CambiatiInforEuro.Text) = False Then CambiatiInforEuro.Text = "0,00"
         If IsNumeric(Bankcharges.Text) = False Then Bankcharges.Text = "0,00"
         ' A negative converted amount sends the user back to NetTransferred before anything is
         ' recalculated.
