@@ -125,7 +125,7 @@ Partial Friend Class Transferhq_IE
 
 
         If Not IsNothing.IsNt(C_ContoDiffC) Then
-            DcDCambio.Text = CaricaValore("conti", "nomeconto", "idconto", C_ContoDiffC)
+            DcDCambio.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_ContoDiffC)
 
         Else
 
