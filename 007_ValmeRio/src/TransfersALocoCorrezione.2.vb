@@ -55,12 +55,12 @@ Partial Class TransfersALocoCorrezione
 
         ' Aggiungi su rendiconto
 
-        On Error Resume Next
+        On Error GoTo err_save
 
 
         ' A transaction number of "-1" posts nothing. An empty number takes the new-entry path;
-        ' any other number takes the edit path. Because errors resume on the next statement, a
-        ' failed step does not stop the later rows from being written.
+        ' any other number takes the edit path. A failed step stops the save, so the later rows
+        ' are not written.
         If Not IsNt(Numerotransazione.Text) And Numerotransazione.Text = "-1" Then
 
         Else
@@ -110,7 +110,7 @@ Partial Class TransfersALocoCorrezione
                 TblOutput = "delete FROM PartitaDoppia "
                 TblOutput = TblOutput & " WHERE NumeroTransazione = "
                 TblOutput = TblOutput & CDbl(Numerotransazione.Text) & " and idsede = " & C_sede_1
-                Call EseguiSqlComm(TblOutput)
+                cn.Execute(TblOutput)
 
                 nrTransazione = Numerotransazione.Text
 
@@ -189,7 +189,7 @@ Partial Class TransfersALocoCorrezione
                 rrcd4.Fields("Badge").Value = N_Badge
             End If
 
-            On Error Resume Next
+            On Error GoTo err_save
 
             rrcd4.Fields("DValuta").Value = 0
             rrcd4.Fields("AValuta").Value = 0
@@ -280,7 +280,7 @@ Partial Class TransfersALocoCorrezione
                 rrcd4.Fields("Badge").Value = N_Badge
             End If
 
-            On Error Resume Next
+            On Error GoTo err_save
 
             rrcd4.Fields("DValuta").Value = 0
             rrcd4.Fields("AValuta").Value = 0
@@ -376,7 +376,7 @@ Partial Class TransfersALocoCorrezione
                     rrcd4.Fields("Badge").Value = N_Badge
                 End If
 
-                On Error Resume Next
+                On Error GoTo err_save
 
                 rrcd4.Fields("DValuta").Value = 0
                 rrcd4.Fields("AValuta").Value = 0
@@ -466,7 +466,7 @@ Partial Class TransfersALocoCorrezione
                     rrcd4.Fields("Badge").Value = N_Badge
                 End If
 
-                On Error Resume Next
+                On Error GoTo err_save
 
                 rrcd4.Fields("DValuta").Value = 0
                 rrcd4.Fields("AValuta").Value = 0
@@ -551,7 +551,7 @@ Partial Class TransfersALocoCorrezione
                     rrcd4.Fields("Badge").Value = N_Badge
                 End If
 
-                On Error Resume Next
+                On Error GoTo err_save
 
                 rrcd4.Fields("DValuta").Value = 0
                 rrcd4.Fields("AValuta").Value = 0
@@ -581,6 +581,15 @@ Partial Class TransfersALocoCorrezione
             Numerotransazione.Text = nrTransazione
 
         End If
+        Exit Sub
+
+err_save:
+        ' The error goes back to Command1_Click, which shows it and stops before the save is
+        ' announced and the form cleared.
+        Dim ErrNumero As Integer = Err.Number
+        Dim ErrTesto As String = Err.Description
+        If rrcd4.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd4.EditMode = ADODB.EditModeEnum.adEditAdd Then rrcd4.CancelUpdate()
+        Err.Raise(ErrNumero, , ErrTesto)
 
 exit_sub:
     End Sub
