@@ -35,7 +35,11 @@ Partial Class TransfersALocoCorrezione
 				' The text passes through ControllaVirgola before FormatNumber rounds it to two
 				' decimals, e.g. 12.5 shows as 12.50.
 				Call ControllaVirgola(ImportoConVirgola)
-				AmountInCurrency.Text = FormatNumber(ImportoConVirgola, 2)
+				If IsNumeric(ImportoConVirgola) = True Then
+					AmountInCurrency.Text = FormatNumber(ImportoConVirgola, 2)
+				Else
+					AmountInCurrency.Text = FormatNumber(0, 2)
+				End If
 			Else
 				AmountInCurrency.Text = FormatNumber(0, 2)
 			End If
@@ -217,6 +221,7 @@ Partial Class TransfersALocoCorrezione
 					DataCombo2.Text = CaricaValore("valute", "descrizione", "id", C_Valuta_1)
 
 				End If
+				Cursor = Cursors.Default
 
 
 
