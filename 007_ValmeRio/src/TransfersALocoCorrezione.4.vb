@@ -101,6 +101,7 @@ Partial Friend Class TransfersALocoCorrezione
         End If
 
 
+        On Error GoTo ErrSalva
         Cursor = System.Windows.Forms.Cursors.AppStarting
         Aggiorna_Lgg()
 
@@ -138,6 +139,7 @@ Partial Friend Class TransfersALocoCorrezione
         rs.Close()
         rs = Nothing
         Close_rrcd()
+        On Error Resume Next
 
 
         ' These updates turn null amounts into 0 across the whole partitadoppia table, not only
@@ -158,6 +160,9 @@ Partial Friend Class TransfersALocoCorrezione
         If TreatForms.IsLd("e_Transferhq") Then Me.Close()
 L0:
         Exit Sub
+ErrSalva:
+        Cursor = System.Windows.Forms.Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
         Resume L0
     End Sub
 
