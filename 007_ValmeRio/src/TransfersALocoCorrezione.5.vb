@@ -35,7 +35,7 @@ Partial Friend Class TransfersALocoCorrezione
         rrcd4.Open(TblOutput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         Dim riga As Long = 1
 
-        Do While riga <> 4
+        Do While riga <> 4 AndAlso Not rrcd4.EOF
 
             On Error Resume Next
             Iddate.Text = CDate(rrcd4.Fields("dataTransazione").Value)
@@ -136,7 +136,7 @@ Partial Friend Class TransfersALocoCorrezione
 
         Close_rrcd()
 
-        If Not IsNothing.IsNt(AmountInCurrency) Then
+        If Not IsNothing.IsNt(AmountInCurrency.Text) AndAlso CDbl(AmountInCurrency.Text) <> 0 AndAlso CDbl(NetTransferred.Text) <> 0 Then
             ExchangeRate.Text = FormatNumber(Math.Round(AmountInCurrency.Text / NetTransferred.Text, 6), 6)
         Else
             ExchangeRate.Text = "1,000000"
@@ -147,9 +147,9 @@ Partial Friend Class TransfersALocoCorrezione
             If IsNothing.IsNt(C_SedeAmm) Then C_SedeAmm = C_SedeCompetenza
         End If
 
-        If IsNothing.IsNt(grossTransferred) Then grossTransferred.Text = CDbl(NetTransferred.Text) + CDbl(Transfercharges.Text)
+        If IsNothing.IsNt(grossTransferred.Text) OrElse CDbl(grossTransferred.Text) = 0 Then grossTransferred.Text = CDbl(NetTransferred.Text) + CDbl(Transfercharges.Text)
 
-        If Not IsNothing.IsNt(grossTransferred) Then
+        If Not IsNothing.IsNt(grossTransferred.Text) AndAlso CDbl(AmountInCurrency.Text) <> 0 AndAlso CDbl(NetTransferred.Text) <> 0 Then
             ExchangeRate.Text = FormatNumber(Math.Round(AmountInCurrency.Text / NetTransferred.Text, 6), 6)
         Else
             ExchangeRate.Text = "1,000000"
