@@ -118,9 +118,9 @@ Partial Friend Class TransfersALocoCorrezione
 		If Not IsNumeric(grossTransferred.Text) Then grossTransferred.Text = "0,00" : Exit Sub
 		grossTransferred.Text = FormatNumber(grossTransferred.Text, 2)
 		' A rate still at exactly 1 for a currency other than 1001 is derived as AmountInCurrency
-		' / NetTransferred to 6 places. This uses the net value from before the recalculation
-		' below, so 1500,00 / 1200,00 gives 1,250000.
-		If C_Valuta_1 <> 1001 And (ExchangeRate.Text + 0) = 1 Then If Not IsNt(AmountInCurrency.Text) And IsNumeric(NetTransferred.Text) Then ExchangeRate.Text = FormatNumber(AmountInCurrency.Text / NetTransferred.Text, 6)
+		' / grossTransferred to 6 places. This uses the gross value just entered, so 1500,00 /
+		' 1200,00 gives 1,250000.
+		If C_Valuta_1 <> 1001 And (ExchangeRate.Text + 0) = 1 Then If Not IsNt(AmountInCurrency.Text) And IsNumeric(grossTransferred.Text) Then ExchangeRate.Text = FormatNumber(AmountInCurrency.Text / grossTransferred.Text, 6)
 		If Not IsNumeric(NetTransferred.Text) Then NetTransferred.Text = "0,00"
 		If Not IsNumeric(Transfercharges.Text) Then Transfercharges.Text = "0,0000"
 		' Net is always recomputed from gross minus charges, replacing any value typed earlier.
