@@ -451,11 +451,11 @@ Continua:
     ''' The order matters. Aggiorna_Lgg fills Numerotransazione_S and Aggiorna_Lgg_C fills
     ''' Numerotransazione_C. Salvataggio_C then writes Numerotransazione_C into the transfer, and
     ''' the link row below reads both boxes. No step can move ahead of the one that produces its
-    ''' number. On Error Resume Next is active throughout, so a failing step does not stop the ones
-    ''' after it.
+    ''' number. An error in a step stops the steps after it, and its message is shown to the
+    ''' user.
     ''' </summary>
     Private Sub Command1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command1.Click
-        On Error Resume Next
+        On Error GoTo ErrH
         If IsNothing.IsNt(F_ContoTransfers) Then MsgBox(S_WarnAccTransfers) : Exit Sub
         If Not IsDate(Iddate.Text) Then MsgBox(S_WrongDate, MsgBoxStyle.Critical) : Iddate.Focus() : Exit Sub
         If IsNothing.IsNt(C_ProgettoRendiconto) Then DcProgetto.Focus() : Exit Sub
@@ -499,7 +499,9 @@ Continua:
         If Not IsNumeric(C_ValutaCredito) Then MsgBox(S_SelCurr) : DataCombo2.Focus() : Exit Sub
 
         ' Euro side: takes AmountInEuro out of the debited bank and books the net and the charges.
+        Numerotransazione_S.Text = ""
         Aggiorna_Lgg()
+        If IsNothing.IsNt(Numerotransazione_S.Text) Then Me.Enabled = True : Exit Sub
 
         Me.Enabled = False
         ' Currency side: moves the net euros from the transfers account into the credited bank,
@@ -543,6 +545,11 @@ Continua:
             .Close()
         End With
 L0:
+        ' A row that a failing step left half written is dropped, so the next save can open the
+        ' recordsets again.
+        If rrcd4.State = ObjectStateEnum.adStateOpen AndAlso rrcd4.EditMode <> EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
+        If rrcd1.State = ObjectStateEnum.adStateOpen AndAlso rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+        Close_rrcd()
         ' Clears the boxes the link row was built from. Both the normal path and the error path
         ' reach this point.
         Azzera()
@@ -550,7 +557,7 @@ L0:
 
         Me.Enabled = True
         Exit Sub
-
+ErrH:
         Me.Enabled = True
         MsgBox(Err.Description)
         Resume L0
@@ -789,8 +796,7 @@ L0:
         rrcd4.Fields("IdSedeAmm").Value = C_SedeAmm
 
 
-        ' From here on, a failing statement shows its message and Resume Next carries on with the
-        ' next one. The row is still written, with that field left as it was.
+        ' From here on, a failing statement stops the posting and Command1_Click shows it.
         On Error GoTo L0
         rrcd4.Fields("DValuta").Value = 0
         rrcd4.Fields("AValuta").Value = 0
@@ -964,8 +970,8 @@ L0:
         Exit Sub
 
 L0:
-        MsgBox(Err.Description)
-        Resume Next
+        ' Command1_Click shows the error and stops the save.
+        Throw Err.GetException()
     End Sub
 	
 	''' <summary>
@@ -1084,8 +1090,7 @@ Continua:
 
 Continua1:
         With rrcd1
-            ' A field that cannot be set is skipped, and the record is still saved.
-            On Error Resume Next
+            ' A field that cannot be set stops the save, and Command1_Click shows why.
             .Fields("Iddate").Value = Iddate.Text
             .Fields("grossTransferred").Value = NettoCambiato.Text
             .Fields("Transfercharges").Value = 0
@@ -1107,7 +1112,6 @@ Continua1:
             ' goes into ValutaCaricata.
             .Fields("Valuta").Value = 1001
             .Fields("ExchangeRateAltraValuta").Value = 1
-            .Fields("AmountInEuro").Value = 0
             .Fields("TransferChargesAV").Value = 0
             .Fields("ValutaCaricata").Value = C_ValutaCredito
             .Fields("idsede").Value = C_SedeC
@@ -1350,7 +1354,7 @@ Continua1:
         Call AggiornaProgressivoPrimaNota(Numerotransazione)
         MsgBox(S_InfoRcdNr & Numerotransazione)
         Numerotransazione_C.Text = Numerotransazione
-        On Error Resume Next
+        On Error GoTo L0
         TblOutput = "select * from partitadoppia where idtransazione =0"
         rrcd4.Open(TblOutput, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         rrcd4.AddNew()
@@ -1521,8 +1525,8 @@ Continua1:
         Exit Sub
 
 L0:
-        MsgBox(Err.Description)
-        Resume Next
+        ' Command1_Click shows the error and stops the save.
+        Throw Err.GetException()
     End Sub
 
     ''' <summary>
