@@ -120,7 +120,7 @@ Partial Friend Class TransfersAcquistoValutaCorr
 				If IsNothing.IsNt(AmountInEuro.Text) = False Then
 					NettoCambiato.Text = FormatNumber(CDbl(AmountInEuro.Text) + 0, 2)
 				End If
-				If IsNothing.IsNt(Bankcharges.Text) = False Then
+				If IsNothing.IsNt(Bankcharges.Text) = False And IsNothing.IsNt(AmountInEuro.Text) = False Then
 					NettoCambiato.Text = FormatNumber(CDbl(AmountInEuro.Text) + 0 - (CDbl(Bankcharges.Text) + 0), 2)
 				End If
 				If IsNothing.IsNt(Bankcharges.Text) = True Then
@@ -130,9 +130,11 @@ Partial Friend Class TransfersAcquistoValutaCorr
 				End If
 			Else
 				
-				' Non-numeric charges become 0.00, but NettoCambiato is not recalculated and keeps
-				' its last value.
+				' Non-numeric charges become 0.00, and NettoCambiato goes back to the amount alone.
 				Bankcharges.Text = FormatNumber(0, 2)
+				If IsNothing.IsNt(AmountInEuro.Text) = False Then
+					NettoCambiato.Text = FormatNumber(CDbl(AmountInEuro.Text) + 0, 2)
+				End If
 				DcSpese.Focus()
 			End If
 		End If
