@@ -31,6 +31,11 @@ Partial Friend Class TransfersAcquistoValutaCorr
             Exit Sub
         End If
 
+        If Not IsNt(Bankcharges.Text) And Not IsNumeric(Bankcharges.Text) Then
+            MsgBox(S_NonCompleto)
+            Bankcharges.Focus()
+            Exit Sub
+        End If
         If Not IsNt(AmountInEuro.Text) Then NettoCambiato.Text = FormatNumber(CDbl(AmountInEuro.Text) + 0, 2)
 
         ' When charges are given this overwrites the value from the line above with the net
@@ -77,6 +82,7 @@ Partial Friend Class TransfersAcquistoValutaCorr
         Enabled = False
         If Not IsNumeric(C_ValutaCredito) Then
             MsgBox(S_SelCurr)
+            Enabled = True
             DataCombo2.Focus()
             Exit Sub
         End If
@@ -109,18 +115,19 @@ Partial Friend Class TransfersAcquistoValutaCorr
         End If
         ' Both transactions are deleted before the save routines run, so they are written again
         ' from scratch rather than added twice.
+        ' From here an error, also one of the save routines, undoes the whole save, re-enables the
+        ' form and shows the message.
+        On Error GoTo errore_cancellazione
+        cn.BeginTrans()
         sql = "delete from partitadoppia where idsede = " & Sede_Passaggio
         sql = sql & vbCrLf & " and numerotransazione = " & NumeroPerSql(Me.Numerotransazione_C.Text)
-        EseguiSqlComm(sql)
+        If IsNumeric(Me.Numerotransazione_C.Text) Then cn.Execute(sql)
 
 
         sql = "delete from partitadoppia where idsede = " & Sede_Passaggio
         sql = sql & vbCrLf & " and numerotransazione = " & NumeroPerSql(Me.Numerotransazione_S.Text)
-        ' From here an error re-enables the form and carries on with the next statement; the first
-        ' delete still runs under On Error Resume Next.
-        On Error GoTo errore_cancellazione
 
-        EseguiSqlComm(sql)
+        If IsNumeric(Me.Numerotransazione_S.Text) Then cn.Execute(sql)
         'salvo le valute
         Aggiorna_Lgg()
         Enabled = False
@@ -171,12 +178,15 @@ Partial Friend Class TransfersAcquistoValutaCorr
             .Update()
             .Close()
         End With
+        cn.CommitTrans()
         Enabled = True
         Me.Close()
         Exit Sub
 errore_cancellazione:
+        cn.RollbackTrans()
         Enabled = True
-        Resume Next
+        MsgBox(Err.Description, vbCritical)
+        Exit Sub
     End Sub
 
     ''' <summary>
