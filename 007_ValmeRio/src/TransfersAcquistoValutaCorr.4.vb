@@ -19,11 +19,11 @@ Partial Friend Class TransfersAcquistoValutaCorr
       C_SedeC = Sede_progetto(C_ProgettoRendiconto)
     End If
 
-    ' From here a failing statement is skipped and the next one runs, so one bad field leaves that
-    ' value unset but the row is still saved.
-    On Error Resume Next
+    ' From here a failing statement stops the save; Command1_Click shows the error and undoes
+    ' every row change of the save.
+    On Error GoTo SalvataggioNow
 
-    Idtr = Numerotransazione_S.Text
+    Idtr = Val(Numerotransazione_S.Text)
 
 
     ' An empty number field gets a fresh progressive number, which is shown to the user.
@@ -41,13 +41,14 @@ Partial Friend Class TransfersAcquistoValutaCorr
       TblOutput = TblOutput & CDbl(Numerotransazione_S.Text)
       TblOutput = TblOutput & " and idsede = "
       TblOutput = TblOutput & Sede_Passaggio
-      EseguiSqlComm(TblOutput)
+      cn.Execute(TblOutput)
       Idtr = Numerotransazione_S.Text
     End If
 
 
     ' This recordset is opened only so AddNew can append rows; no row it returns is read.
     TblOutput = "select * from partitadoppia where idtransazione =0"
+    If rrcd4.State = ADODB.ObjectStateEnum.adStateOpen Then rrcd4.Close()
     rrcd4.Open(TblOutput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
 
@@ -105,7 +106,7 @@ Partial Friend Class TransfersAcquistoValutaCorr
     If IsNt(C_SedeAmm) Then C_SedeAmm = C_SedeC
     rrcd4.Fields("IdSedeAmm").Value = C_SedeAmm
 
-    On Error Resume Next
+    On Error GoTo SalvataggioNow
     rrcd4.Fields("DValuta").Value = 0
     rrcd4.Fields("AValuta").Value = 0
     ' Both fields always end at 0, since each amount is multiplied by zero.
@@ -172,7 +173,7 @@ Partial Friend Class TransfersAcquistoValutaCorr
     rrcd4.Fields("IdSedeAmm").Value = C_SedeAmm
 
 
-    On Error Resume Next
+    On Error GoTo SalvataggioNow
     rrcd4.Fields("DValuta").Value = 0
     rrcd4.Fields("AValuta").Value = 0
     rrcd4.Fields("DValuta").Value = rrcd4.Fields("importodepositi").Value * 0
@@ -243,7 +244,7 @@ Partial Friend Class TransfersAcquistoValutaCorr
       rrcd4.Fields("IdSedeCompetenza").Value = C_SedeC
       If IsNt(C_SedeAmm) Then C_SedeAmm = C_SedeC
       rrcd4.Fields("IdSedeAmm").Value = C_SedeAmm
-      On Error Resume Next
+      On Error GoTo SalvataggioNow
       rrcd4.Fields("DValuta").Value = 0
       rrcd4.Fields("AValuta").Value = 0
       rrcd4.Fields("DValuta").Value = rrcd4.Fields("importodepositi").Value * 0
@@ -265,8 +266,9 @@ Partial Friend Class TransfersAcquistoValutaCorr
 
 
 SalvataggioNow:
-    MsgBox(Err.Description)
-    Resume Next
+    Dim ErroreLgg As Exception = Err.GetException()
+    If rrcd4.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd4.EditMode = ADODB.EditModeEnum.adEditAdd Then rrcd4.CancelUpdate()
+    Throw ErroreLgg
 
 
 
