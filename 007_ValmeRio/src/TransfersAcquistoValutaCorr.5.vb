@@ -111,8 +111,8 @@ EventExitSub:
 
         With rrcd1
             ' This stays in effect for the rest of the method. A field that cannot be set,
-            ' including a non-numeric text, is skipped, and both Update calls still run.
-            On Error Resume Next
+            ' including a non-numeric text, or a failed Update stops the save and is shown.
+            On Error GoTo ErrSalvataggio
             .Fields("Iddate").Value = Iddate.Text
             ' Charges are written as 0, so gross and net transferred are the same value.
             .Fields("grossTransferred").Value = NettoCambiato.Text
@@ -134,7 +134,6 @@ EventExitSub:
             .Fields("IDContoSpese").Value = 0
             .Fields("Valuta").Value = 1001
             .Fields("ExchangeRateAltraValuta").Value = 1
-            .Fields("AmountInEuro").Value = 0
             .Fields("TransferChargesAV").Value = 0
             .Fields("ValutaCaricata").Value = C_ValutaCredito
             .Fields("idsede").Value = C_SedeC
@@ -158,6 +157,13 @@ EventExitSub:
         ' only its autonumber and the composed id is lost.
         rrcd1.Update()
         Close_rrcd()
+        Exit Sub
+ErrSalvataggio:
+        ' Command1_Click shows the error and undoes the save.
+        Dim ErroreSalvataggio As Exception = Err.GetException()
+        If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+        Close_rrcd()
+        Throw ErroreSalvataggio
     End Sub
 
 
