@@ -92,9 +92,8 @@ Partial Friend Class TransfersAcquistoValutaCorr
 		rrcd4("IdSedeAmm").Value = C_SedeAmm
 		
 		
-		' From here on, a failing assignment is skipped and the row is still saved with whatever
-		' fields were set.
-		On Error Resume Next
+		' From here on, a failing assignment stops the save and reports the error.
+		On Error GoTo errore_Aggiorna_Lgg_C
 		rrcd4("DValuta").Value = 0
 		rrcd4("AValuta").Value = 0
 		' For currency 1001 the local amounts are copied from the euro amounts, which is why
@@ -182,7 +181,7 @@ Partial Friend Class TransfersAcquistoValutaCorr
 		rrcd4("IdSedeCompetenza").Value = C_SedeC
 		rrcd4("IdSedeAmm").Value = C_SedeAmm
 		
-		On Error Resume Next
+		On Error GoTo errore_Aggiorna_Lgg_C
 		rrcd4("DValuta").Value = 0
 		rrcd4("AValuta").Value = 0
 		If rrcd4("IdValuta").Value = 1001 Then
@@ -209,11 +208,13 @@ Partial Friend Class TransfersAcquistoValutaCorr
 		Call Close_rrcd()
 		Exit Sub
 		
-' After the message, execution resumes at the next statement, so the remaining fields and rows are
-' still processed.
+' The half-written row is dropped and the error goes to Command1_Click, which shows it and undoes
+' the save.
 errore_Aggiorna_Lgg_C: 
-		MsgBox(Err.Description)
-Resume Next
+		Dim ErroreLggC As Exception = Err.GetException()
+		If rrcd4.State = ADODB.ObjectStateEnum.adStateOpen Then rrcd4.CancelUpdate()
+		Call Close_rrcd()
+		Throw ErroreLggC
 	End Sub
 	Private Sub DataCombo2_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs)  Handles DataCombo2.SelectionChangeCommitted
 
