@@ -19,7 +19,7 @@ Partial Friend Class TransfersHQCambiaValutaIE
 		If Not IsNothing.IsNt(C_progetto_Crendiconto_C) And C_progetto_Crendiconto_C > 10000001 Then
 			C_SedeCompetenza_C = Sede_progetto(C_progetto_Crendiconto_C)
 		End If
-		On Error Resume Next
+		On Error GoTo ERRORI
 
 		Id_Progetto = C_progetto_Crendiconto_C
 		' The counter is taken and shown before the difference is validated, so an exit at the
@@ -108,6 +108,7 @@ Partial Friend Class TransfersHQCambiaValutaIE
 		rrcd4.Fields("IsoValuta").Value = F_ValutaIso(F_ValutaReport(rrcd4.Fields("idprogettorendiconto").Value))
 		rrcd4.Fields("TassoCambio").Value = 1 / F_TassoRendiconto(StringaValuta(rrcd4.Fields("IdValuta").Value), rrcd4.Fields("DataReport").Value, rrcd4.Fields("idprogettorendiconto").Value)
 
+		On Error GoTo ERRORI
 		Cn_rcd1Update(rrcd4)
 
 		rrcd4.AddNew()
@@ -182,6 +183,7 @@ Partial Friend Class TransfersHQCambiaValutaIE
 		rrcd4.Fields("IsoValuta").Value = F_ValutaIso(F_ValutaReport(rrcd4.Fields("idprogettorendiconto").Value))
 		rrcd4.Fields("TassoCambio").Value = 1 / F_TassoRendiconto(StringaValuta(rrcd4.Fields("IdValuta").Value), rrcd4.Fields("DataReport").Value, rrcd4.Fields("idprogettorendiconto").Value)
 
+		On Error GoTo ERRORI
 		rrcd4.Update()
 
 		On Error Resume Next
@@ -195,6 +197,7 @@ UscitaPrimaNota3:
 
 ERRORI:
 		MsgBox(Err.Description)
+		If rrcd4.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd4.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
 		Resume UscitaPrimaNota3
 	End Sub
 
