@@ -46,12 +46,11 @@ Partial Friend Class TransfersHQCambiaValutaIE
 
         End If
 
-        If Not IsNothing.IsNt(CambiatiInforEuro.Text) Then
+        If Not IsNothing.IsNt(CambiatiInforEuro.Text) AndAlso CDbl(CambiatiInforEuro.Text) <> 0 Then
 
             ' The rate is the local amount per unit of converted amount, rounded to 6 places. For
             ' example, grossbirr 5500,00 over CambiatiInforEuro 100,00 gives 55,000000. If the
-            ' converted amount is zero, CDec fails on the infinite result and, under On Error
-            ' Resume Next, the previous xRate_C is shown.
+            ' converted amount is zero, the Else branch sets the rate to 1.
             xRate_C = CDec(Math.Round(grossbirr.Text / CambiatiInforEuro.Text, 6))
 
             ExchangeRate_C.Text = FormatNumber(xRate_C, 6)
@@ -210,6 +209,7 @@ Partial Friend Class TransfersHQCambiaValutaIE
 
         End With
 
+        On Error GoTo 0
         rrcd1.Update()
         Close_rrcd()
 
@@ -286,7 +286,7 @@ Partial Friend Class TransfersHQCambiaValutaIE
 
         Else
 
-            TblInput = TblInput & " gruppicoge.budgetitem like '050.030%'"
+            TblInput = TblInput & " (gruppicoge.budgetitem like '050.030%'"
 
         End If
 
@@ -353,7 +353,7 @@ Partial Friend Class TransfersHQCambiaValutaIE
 
         Else
 
-            TblInput = TblInput & " gruppicoge.budgetitem like '050.030%'"
+            TblInput = TblInput & " (gruppicoge.budgetitem like '050.030%'"
 
         End If
         TblInput = TblInput & " and conti.idprogetto = 10000001"
