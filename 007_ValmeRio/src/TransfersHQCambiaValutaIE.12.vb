@@ -412,7 +412,7 @@ Partial Friend Class TransfersHQCambiaValutaIE
     End Sub
 
     Private Sub NetTransferred_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles NetTransferred.Leave
-        If IsNothing.IsNt(AmountInCurrency.Text) = False And IsNothing.IsNt(NetTransferred.Text) = False Then
+        If IsNothing.IsNt(AmountInCurrency.Text) = False And IsNothing.IsNt(NetTransferred.Text) = False AndAlso IsNumeric(AmountInCurrency.Text) AndAlso IsNumeric(NetTransferred.Text) AndAlso CDbl(NetTransferred.Text) <> 0 Then
             ' The rate is the currency amount divided by the net amount, kept to 6 decimals. For
             ' example, 1500 / 1000 gives 1.500000. If either field is empty the rate falls back to
             ' 1.
@@ -433,7 +433,7 @@ Partial Friend Class TransfersHQCambiaValutaIE
         ' Non-numeric fields were reset to 0,00 just above so CDbl does not fail here.
         received.Text = FormatNumber(CDbl(grossbirr.Text) - CDbl(Bankcharges.Text), 2)
 
-        If IsNothing.IsNt(CambiatiInforEuro.Text) = False Then
+        If IsNothing.IsNt(CambiatiInforEuro.Text) = False AndAlso IsNumeric(CambiatiInforEuro.Text) AndAlso CDbl(CambiatiInforEuro.Text) <> 0 Then
             ' This rate is the gross amount divided by the amount changed. For example, 30000 /
             ' 1000 gives 30.000000. If the amount changed is empty the rate is 1.
             ExchangeRate_C.Text = FormatNumber(CDbl(grossbirr.Text) / CDbl(CambiatiInforEuro.Text), 6)
@@ -487,7 +487,7 @@ Partial Friend Class TransfersHQCambiaValutaIE
 
 
         ' Leaving the field empty stores 0,00, so later calculations always find a number.
-        If IsNothing.IsNt(received.Text) = False Then
+        If IsNothing.IsNt(received.Text) = False AndAlso IsNumeric(received.Text) Then
 
             received.Text = FormatNumber(received.Text, 2)
 
