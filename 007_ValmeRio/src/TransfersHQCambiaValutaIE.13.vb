@@ -14,13 +14,13 @@ Partial Class TransfersHQCambiaValutaIE
 
         ' The competence office is looked up only for project ids above 10000001.
         If IsNt(C_progetto_Crendiconto_C) = False And C_progetto_Crendiconto_C > 10000001 Then C_SedeCompetenza_C = Sede_progetto(C_progetto_Crendiconto_C)
-        ' A non-numeric rate exits before a journal number is allocated or any row is written.
-        If IsNumeric(ExchangeRate_C.Text) = False Then Exit Sub
+        ' Outside 1001, a non-numeric rate exits before a journal number is allocated or any row is written.
+        If IsNumeric(ExchangeRate_C.Text) = False And C_ValutaC <> 1001 Then Exit Sub
         ' With C_ValutaC 1001 the rate is forced to 1, so the division below leaves the amount
         ' unchanged.
         If C_ValutaC = 1001 Then ExchangeRate_C.Text = 1
         ' Received is gross less charges. For example, 10,000 - 250 = 9,750.
-        received.Text = CDbl(grossbirr.Text) + 0 - (CDbl(Bankcharges.Text) + 0)
+        received.Text = CDbl(grossbirr.Text) + 0 - (If(IsNt(Bankcharges.Text) = True, 0, CDbl(Bankcharges.Text)) + 0)
         ' For example, a received amount of 9,750 at a rate of 65 gives C_received = 150.00. It is
         ' rounded to 2 places before C_bank is taken from it.
         C_received = CDbl(received.Text) / CDbl(ExchangeRate_C.Text)
@@ -51,6 +51,7 @@ Partial Class TransfersHQCambiaValutaIE
         Numerotransazione_C.Text = P_NumeroRecord
         ' This query is used only as the target for AddNew.
         TblOutput = "select * from partitadoppia where idtransazione =0"
+        On Error GoTo ERR_Renamed
         rrcd4.Open(TblOutput, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         ' First line: the transfer account is debited with the gross amount sent.
         rrcd4.AddNew()
@@ -112,7 +113,7 @@ Partial Class TransfersHQCambiaValutaIE
         ' set here.
         If IsNt(C_SedeAmm1) Then C_SedeAmm1 = C_SedeCompetenza_C
         rrcd4.Fields("IdSedeAmm").Value = C_SedeAmm1
-        On Error Resume Next
+        On Error GoTo ERR_Renamed
         rrcd4.Fields("DValuta").Value = 0
         rrcd4.Fields("AValuta").Value = 0
         ' For 1001 the amount columns mirror the euro columns.
@@ -191,7 +192,7 @@ Partial Class TransfersHQCambiaValutaIE
             rrcd4.Fields("IdSedeCompetenza").Value = C_SedeCompetenza_C
         End If
         rrcd4.Fields("IdSedeAmm").Value = C_SedeAmm1
-        On Error Resume Next
+        On Error GoTo ERR_Renamed
         rrcd4.Fields("DValuta").Value = 0
         rrcd4.Fields("AValuta").Value = 0
         If rrcd4.Fields("IdValuta").Value = 1001 Then
@@ -267,7 +268,7 @@ Partial Class TransfersHQCambiaValutaIE
             rrcd4.Fields("IdSedeCompetenza").Value = C_SedeCompetenza_C
         End If
         rrcd4.Fields("IdSedeAmm").Value = C_SedeAmm1
-        On Error Resume Next
+        On Error GoTo ERR_Renamed
         rrcd4.Fields("DValuta").Value = 0
         rrcd4.Fields("AValuta").Value = 0
         If rrcd4.Fields("IdValuta").Value = 1001 Then
@@ -292,6 +293,7 @@ Fine:
         Exit Sub
 ERR_Renamed:
         MsgBox(Err.Description)
+        If rrcd4.State = ObjectStateEnum.adStateOpen AndAlso rrcd4.EditMode <> EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
         Resume Fine
     End Sub
 
