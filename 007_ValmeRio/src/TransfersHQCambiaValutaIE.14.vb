@@ -12,9 +12,9 @@ Partial Friend Class TransfersHQCambiaValutaIE
         ' A transfer from a project to itself books nothing.
         If C_progetto_Crendiconto_C = C_ProgettoRendiconto Then Exit Sub
 
-        ' From here on a failing statement is skipped and the next one runs. A field whose
-        ' assignment fails keeps its earlier value, and the row is still saved.
-        On Error Resume Next
+        ' From here on a failing statement jumps to Errore, which shows the message and closes
+        ' the recordsets.
+        On Error GoTo Errore
         rrcd0.Open("SELECT  idconto, IDConto1 From TabellaContiUtiliTransfersHq where id = 1 ", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         Dim Conto1 As Double
@@ -126,11 +126,11 @@ Partial Friend Class TransfersHQCambiaValutaIE
         End If
 
         If IsNt(C_SedeAmm1) Then C_SedeAmm1 = rrcd4("IdSedeCompetenza").Value
-        On Error Resume Next
+        On Error GoTo Errore
 
         rrcd4("IdSedeAmm").Value = C_SedeAmm1
 
-        On Error Resume Next
+        On Error GoTo Errore
 
         rrcd4("DValuta").Value = 0
         rrcd4("AValuta").Value = 0
@@ -232,7 +232,7 @@ Partial Friend Class TransfersHQCambiaValutaIE
         If IsNt(C_SedeAmm1) Then C_SedeAmm1 = rrcd4("IdSedeCompetenza").Value
         rrcd4("IdSedeAmm").Value = C_SedeAmm1
 
-        On Error Resume Next
+        On Error GoTo Errore
         rrcd4("DValuta").Value = 0
         rrcd4("AValuta").Value = 0
         If rrcd4("IdValuta").Value = 1001 Then
@@ -324,13 +324,13 @@ Partial Friend Class TransfersHQCambiaValutaIE
             rrcd4("IdSedeCompetenza").Value = C_SedeC
         End If
 
-        On Error Resume Next
+        On Error GoTo Errore
         ' The second pair uses C_SedeAmm, not C_SedeAmm1. Each project side keeps its own
         ' administrative office.
         If IsNt(C_SedeAmm) Then C_SedeAmm = rrcd4("IdSedeCompetenza").Value
         rrcd4("IdSedeAmm").Value = C_SedeAmm
 
-        On Error Resume Next
+        On Error GoTo Errore
 
         rrcd4("DValuta").Value = 0
         rrcd4("AValuta").Value = 0
@@ -421,7 +421,7 @@ Partial Friend Class TransfersHQCambiaValutaIE
         If IsNt(C_SedeAmm) Then C_SedeAmm = rrcd4("IdSedeCompetenza").Value
         rrcd4("IdSedeAmm").Value = C_SedeAmm
 
-        On Error Resume Next
+        On Error GoTo Errore
 
         rrcd4("DValuta").Value = 0
         rrcd4("AValuta").Value = 0
@@ -456,6 +456,7 @@ Fine:
 
 Errore:
         MsgBox(Err.Description)
+        If rrcd4.State = ObjectStateEnum.adStateOpen AndAlso rrcd4.EditMode <> EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
         Resume Fine
 
     End Sub
