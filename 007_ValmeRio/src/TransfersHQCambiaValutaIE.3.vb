@@ -7,7 +7,7 @@ Partial Class TransfersHQCambiaValutaIE
 
     Private Sub Visualizza_G()
 
-        Cursor = Cursors.Default
+        Cursor = Cursors.WaitCursor
 
         TblInput = " SELECT "
         TblInput = TblInput & " Sum([importoprelievi]-[importodepositi]) AS [Currency], "
@@ -73,9 +73,9 @@ Partial Class TransfersHQCambiaValutaIE
         rrcd1.AddNew()
 
         With rrcd1
-            ' From here on a field that fails to take its value is skipped and the remaining
-            ' fields are still assigned.
-            On Error Resume Next
+            ' From here on a field that fails to take its value stops the save and the error is
+            ' passed to the caller.
+            On Error GoTo 0
             .Fields("Iddate").Value = Iddate.Text
             ' Charges are written as zero, so gross and net both take the net amount, as grossbirr
             ' and Received both take the amount in currency.
