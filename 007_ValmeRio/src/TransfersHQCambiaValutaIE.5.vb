@@ -272,8 +272,9 @@ Partial Friend Class TransfersHQCambiaValutaIE
             grossbirr.Focus()
             Exit Sub
         End If
-        ' From here any conversion or formatting error is ignored and the remaining lines still
-        ' run, so fields can keep their previous values.
+        ' From here a failed exchange conversion returns to the gross amount field; any other
+        ' conversion or formatting error is ignored and the remaining lines still run, so fields
+        ' can keep their previous values.
         On Error Resume Next
         Dim cambio1 As Double
 
@@ -282,6 +283,10 @@ Partial Friend Class TransfersHQCambiaValutaIE
             With DataCombo2
                 cmb = DataCombo2
                 cambio1 = Cambio(cmb.Text, CDbl(grossbirr.Text), Iddate.Text)
+                If Err.Number <> 0 Then
+                    grossbirr.Focus()
+                    Exit Sub
+                End If
             End With
             CambiatiInforEuro.Text = FormatNumber(Math.Round(cambio1, 2), 2)
         Else
