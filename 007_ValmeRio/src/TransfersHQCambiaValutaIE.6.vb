@@ -83,7 +83,7 @@ Partial Friend Class TransfersHQCambiaValutaIE
         ' The rate is recomputed each time the charges field is left, whatever the charges hold.
         ' Example: 250000 / 5000 gives 50,000000. When IsNt holds for the euro amount, the rate is
         ' set to 1.
-        If Not IsNt(CambiatiInforEuro.Text) Then
+        If Not IsNt(CambiatiInforEuro.Text) And IsNumeric(grossbirr.Text) Then
             xRate_C = Math.Round(grossbirr.Text / CambiatiInforEuro.Text, 6)
             ExchangeRate_C.Text = FormatNumber(xRate_C, 6)
         Else
@@ -101,7 +101,9 @@ Partial Friend Class TransfersHQCambiaValutaIE
         If KeyCode = System.Windows.Forms.Keys.F10 And Shift = 0 Then
             ' F10 looks up the euro value of the gross amount for the currency in DataCombo2 at
             ' the date in Iddate.
+            Err.Clear()
             Dim xCambio As Double = CambiUtilizza.Cambio(DataCombo2.Text, CDbl(grossbirr.Text), Iddate.Text)
+            If Err.Number <> 0 Then Exit Sub
             CambiatiInforEuro.Text = FormatNumber(xCambio, 2)
             ' The difference is taken after CambiatiInforEuro is reformatted, so it uses the
             ' 2-decimal value. Example: 1000,00 - 980,00 = 20,00.
@@ -310,7 +312,7 @@ Partial Friend Class TransfersHQCambiaValutaIE
         Else
             If IsNt(C_SedeC) Then
                 Me.C_SedeC = Identificasede.Id_SedeGlobale
-                If IsNt(C_SedeC) Then C_SedeAmm = C_SedeC
+                If IsNt(C_SedeAmm) Then C_SedeAmm = C_SedeC
             End If
             ComboSede.Text = CaricaValore("elencosedi", "città", "idsede", C_SedeC)
             ComboSedeAmm.Text = CaricaValore("elencosedi", "città", "idsede", C_SedeAmm)
