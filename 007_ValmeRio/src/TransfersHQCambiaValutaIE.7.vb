@@ -61,7 +61,7 @@ Partial Friend Class TransfersHQCambiaValutaIE
     Private Sub ComboSedeAmm_KeyPress(ByVal eventSender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ComboSedeAmm.KeyPress
         Dim KeyAscii As Short = Asc(e.KeyChar)
         If KeyAscii = 13 Or KeyAscii = 9 Then
-            If IsNothing.IsNt(C_SedeAmm) = True Then ComboSedeAmm.Text = CaricaValoriControlli.CaricaValore("elencosedi", "città", "idsede", C_SedeAmm)
+            If IsNothing.IsNt(C_SedeAmm) = False Then ComboSedeAmm.Text = CaricaValoriControlli.CaricaValore("elencosedi", "città", "idsede", C_SedeAmm)
             Visualizza()
             DataCombo1.Focus()
         End If
@@ -234,6 +234,7 @@ Partial Friend Class TransfersHQCambiaValutaIE
         End If
         If IsNothing.IsNt(Importo_cambiato) Then Importo_cambiato = AmountInCurrency.Text + 0
         If IsNothing.IsNt(Parziale_Euro_Cambiato) Then Parziale_Euro_Cambiato = NetTransferred.Text + 0
+        On Error GoTo ERR1
 
 
         ' The outgoing entries are posted with the amounts negated. For example, 1000 is shown as
@@ -300,6 +301,8 @@ l0:
         Exit Sub
 ERR1:
         MsgBox(Err.Description)
+        If rrcd1.State = ObjectStateEnum.adStateOpen AndAlso rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+        Close_rrcd()
         Resume l0
     End Sub
     ''' <summary>
