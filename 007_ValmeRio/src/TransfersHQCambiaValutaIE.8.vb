@@ -44,7 +44,7 @@ Partial Friend Class TransfersHQCambiaValutaIE
             NetTransferred.Text = CambiatiInforEuro.Text
         End If
 
-        If IsNothing.IsNt(NetTransferred.Text) = False Then
+        If IsNothing.IsNt(NetTransferred.Text) = False And IsNothing.IsNt(CambiatiInforEuro.Text) = False Then
             ' Difference is net transferred minus euro exchanged. For example, 102.50 - 100 gives
             ' 2.50.
             DiffCambioCambiati.Text = FormatNumber(CDbl(NetTransferred.Text) + 0 - (CDbl(CambiatiInforEuro.Text) + 0), 2)
