@@ -9,6 +9,7 @@ Partial Friend Class TransfersHQCambiaValutaIE
     Private Sub AggLgg_CambioScarica()
       
         Dim Numerotransazione As Double
+        Dim InTransazione As Boolean = False
 
         Dim R_PrimaNota As adodb.Recordset
 
@@ -18,9 +19,8 @@ Partial Friend Class TransfersHQCambiaValutaIE
         If IsNothing.IsNt(C_ProgettoRendiconto) = False And C_ProgettoRendiconto > 10000001 Then
             C_SedeC = Funzioni.Sede_progetto(C_ProgettoRendiconto)
         End If
-        ' From here a failing statement does not stop the method; execution carries on with the
-        ' next line.
-        On Error Resume Next
+        ' From here a failing statement jumps to the handler at the end of the method.
+        On Error GoTo ERR_AggLgg_CambioScarica
 
         Id_Progetto = C_ProgettoRendiconto
         ' Leaves without a message, with the date box focused, when this check on the date fails.
@@ -51,6 +51,8 @@ Partial Friend Class TransfersHQCambiaValutaIE
                 ' This filter only opens an updatable recordset for AddNew; the rows it returns
                 ' are not read.
                 TblOutput = "select * from partitadoppia where idtransazione =0"
+                cn.BeginTrans()
+                InTransazione = True
                 rrcd4.Open(TblOutput, cn, adodb.CursorTypeEnum.adOpenKeyset, adodb.LockTypeEnum.adLockPessimistic)
 
                 rrcd4.AddNew()
@@ -127,7 +129,7 @@ Partial Friend Class TransfersHQCambiaValutaIE
                 ' set.
                 If IsNothing.IsNt(C_SedeAmm) Then C_SedeAmm = C_SedeC
                 rrcd4("IdSedeAmm").Value = C_SedeAmm
-                On Error Resume Next
+                On Error GoTo ERR_AggLgg_CambioScarica
 
 
                 rrcd4("DValuta").Value = 0
@@ -219,7 +221,7 @@ Partial Friend Class TransfersHQCambiaValutaIE
                 End If
                 If IsNothing.IsNt(C_SedeAmm) Then C_SedeAmm = C_SedeC
                 rrcd4("IdSedeAmm").Value = C_SedeAmm
-                On Error Resume Next
+                On Error GoTo ERR_AggLgg_CambioScarica
 
 
                 rrcd4("DValuta").Value = 0
@@ -241,6 +243,8 @@ Partial Friend Class TransfersHQCambiaValutaIE
 
 
                 rrcd4.Close()
+                cn.CommitTrans()
+                InTransazione = False
                 Me.Numerotransazione_S.Text = Numerotransazione
                 ' Runs only after both rows are written and the recordset is closed, using the
                 ' same transaction number and the global office.
@@ -249,6 +253,11 @@ EXIT_AggLgg_CambioScarica:
                 Exit Sub
 ERR_AggLgg_CambioScarica:
                 MsgBox(Err.Description)
+                If rrcd4.State = adodb.ObjectStateEnum.adStateOpen AndAlso rrcd4.EditMode <> adodb.EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
+                If InTransazione Then
+                    InTransazione = False
+                    cn.RollbackTrans()
+                End If
                 Resume EXIT_AggLgg_CambioScarica
             End If
         End If
