@@ -328,7 +328,7 @@ Partial Friend Class TransfersHQCambiaValutaIECorr
             ' / 8,000 = 1.250000.
             ExchangeRate.Text = FormatNumber(System.Math.Round(CDbl(AmountInCurrency.Text) / CDbl(NetTransferred.Text), 6), 6)
         Else
-            ExchangeRate_C.Text = FormatNumber(1, 6)
+            ExchangeRate.Text = FormatNumber(1, 6)
         End If
     End Sub
 
