@@ -17,7 +17,7 @@ Partial Class TransfersHQCambiaValutaIECorr
         End If
         ' Adding 0 turns each text value into a number before subtracting. Received is gross minus
         ' charges, in local currency.
-        received.Text = Grossbirr.Text + 0 - (Bankcharges.Text + 0)
+        received.Text = Grossbirr.Text + 0 - (If(IsNothing.IsNt(Bankcharges.Text), 0, Bankcharges.Text + 0))
         C_received = received.Text / ExchangeRate_C.Text
         C_received = Math.Round(C_received, 2)
         C_Transferred = Math.Round(CDec(CambiatiInforEuro.Text), 2)
@@ -134,7 +134,7 @@ Partial Class TransfersHQCambiaValutaIECorr
         rrcd4.Update()
 
 
-        ' The bank row records the received local amount as a deposit, with C_Transferred as its
+        ' The bank row records the received local amount as a deposit, with C_received as its
         ' reporting deposit.
         rrcd4.AddNew()
 
@@ -158,7 +158,7 @@ Partial Class TransfersHQCambiaValutaIECorr
         rrcd4.Fields("europrelievi").Value = 0
         rrcd4.Fields("eurodepositi").Value = 0
         rrcd4.Fields("importodepositi").Value = received.Text
-        rrcd4.Fields("eurodepositi").Value = C_Transferred
+        rrcd4.Fields("eurodepositi").Value = C_received
 
         If rrcd4.Fields("importodepositi").Value < 0 Then
             rrcd4.Fields("importoprelievi").Value = rrcd4.Fields("importodepositi").Value * -1
