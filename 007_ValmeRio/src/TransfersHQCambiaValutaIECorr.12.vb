@@ -7,9 +7,9 @@ Partial Class TransfersHQCambiaValutaIECorr
     Private Sub Aggiorna_Lgg_Sede()
         ' Nothing is posted when both sides name the same project.
         If C_progetto_Crendiconto_C = C_ProgettoRendiconto Then Exit Sub
-        ' From here a failing statement is skipped and the next one runs. If the query returns no
-        ' row, the read fails and Cassa2 stays 0.
-        On Error Resume Next
+        ' From here a failing statement shows its message and stops the posting. If the query
+        ' returns no row, the read fails and nothing is posted.
+        On Error GoTo ERR1
         rrcd0.Open("SELECT  idconto, IDConto1 From TabellaContiUtiliTransfersHq where id = 1 ", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         Dim Cassa2 As Double
 
@@ -103,9 +103,9 @@ Partial Class TransfersHQCambiaValutaIECorr
             rrcd4!IdSedeCompetenza = C_SedeCompetenza_C
         End If
         If IsNothing.IsNt(C_SedeAmm1) Then C_SedeAmm1 = rrcd4!IdSedeCompetenza
-        On Error Resume Next
+        On Error GoTo ERR1
         rrcd4!idSedeAmm = C_SedeAmm1
-        On Error Resume Next
+        On Error GoTo ERR1
         rrcd4!DValuta = 0
         rrcd4!AValuta = 0
 
@@ -115,8 +115,8 @@ Partial Class TransfersHQCambiaValutaIECorr
         rrcd4!DValuta = rrcd4!importodepositi * 0
         rrcd4!AValuta = rrcd4!importoprelievi * 0
         ' Reporting amount = local amount × rate. For example, 1000 × 0.02 = 20, and TassoCambio
-        ' is stored as 1 / 0.02 = 50. A zero rate makes the division fail, and under Resume Next
-        ' TassoCambio is then left unset.
+        ' is stored as 1 / 0.02 = 50. A zero rate makes the division fail, and the posting then
+        ' stops with a message.
         rrcd4!Darerendiconto = rrcd4!importodepositi * F_TassoRendiconto(StringaValuta(rrcd4!IdValuta), rrcd4!DataReport, rrcd4!idprogettorendiconto)
         rrcd4!Avererendiconto = rrcd4!importoprelievi * F_TassoRendiconto(StringaValuta(rrcd4!IdValuta), rrcd4!DataReport, rrcd4!idprogettorendiconto)
         rrcd4!IsoValuta = F_ValutaIso(F_ValutaReport(rrcd4!idprogettorendiconto))
@@ -179,7 +179,7 @@ Partial Class TransfersHQCambiaValutaIECorr
         End If
         If IsNothing.IsNt(C_SedeAmm1) Then C_SedeAmm1 = rrcd4!IdSedeCompetenza
         rrcd4!idSedeAmm = C_SedeAmm1
-        On Error Resume Next
+        On Error GoTo ERR1
         rrcd4!DValuta = 0
         rrcd4!AValuta = 0
 
@@ -256,10 +256,10 @@ Partial Class TransfersHQCambiaValutaIECorr
         Else
             rrcd4!IdSedeCompetenza = C_SedeC
         End If
-        On Error Resume Next
+        On Error GoTo ERR1
         If IsNothing.IsNt(C_SedeAmm) Then C_SedeAmm = rrcd4!IdSedeCompetenza
         rrcd4!idSedeAmm = C_SedeAmm
-        On Error Resume Next
+        On Error GoTo ERR1
         rrcd4!DValuta = 0
         rrcd4!AValuta = 0
 
@@ -329,7 +329,7 @@ Partial Class TransfersHQCambiaValutaIECorr
         End If
         If IsNothing.IsNt(C_SedeAmm) Then C_SedeAmm = rrcd4!IdSedeCompetenza
         rrcd4!idSedeAmm = C_SedeAmm
-        On Error Resume Next
+        On Error GoTo ERR1
         rrcd4!DValuta = 0
         rrcd4!AValuta = 0
 
