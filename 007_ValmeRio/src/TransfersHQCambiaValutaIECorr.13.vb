@@ -79,6 +79,7 @@ Partial Friend Class TransfersHQCambiaValutaIECorr
         ' this lookup on the bank row.
         sql = sql & vbCrLf & " and not idconto = " & C_ContoSpese_C
         rrcd1.Open(sql, cn, 1, 3)
+        Try
         With rrcd1
             ' An existing row is updated in place; a new one is added only when none matches.
             If .EOF Then
@@ -134,6 +135,12 @@ Partial Friend Class TransfersHQCambiaValutaIECorr
             .Update()
             .Close()
         End With
+        Finally
+            If rrcd1.State <> 0 Then
+                If rrcd1.EditMode <> 0 Then rrcd1.CancelUpdate()
+                rrcd1.Close()
+            End If
+        End Try
     End Sub
     ''' <summary>
     ''' Saves the bank-charges row, booked against the bank account.
@@ -159,8 +166,7 @@ Partial Friend Class TransfersHQCambiaValutaIECorr
         sql = sql & vbCrLf & "  numerotransazione = " & Val(Numerotransazione_C.Text) & " and idsede = " & Sede_Passaggio
         sql = sql & vbCrLf & " and  (idconto = " & F_ContoTransfers() & " or idconto = " & C_ContoBanca_C & ")"
 
-        ' From here any error skips to the next statement, so the remaining fields are still
-        ' written and saved.
+        ' From here any error closes the open recordsets and is raised to the caller.
         On Error GoTo Err
         rrcd20.Open(sql, cn, 1, 2)
 
@@ -234,7 +240,12 @@ Partial Friend Class TransfersHQCambiaValutaIECorr
         End With
         Exit Sub
 Err:
-        Resume Next
+        If rrcd20.State <> 0 Then rrcd20.Close()
+        If rrcd1.State <> 0 Then
+            If rrcd1.EditMode <> 0 Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        Throw Err.GetException()
     End Sub
 
     ''' <summary>
