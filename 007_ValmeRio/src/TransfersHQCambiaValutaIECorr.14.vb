@@ -105,7 +105,7 @@ Partial Friend Class TransfersHQCambiaValutaIECorr
             DcProgetto.Text = StampaRicevuta.F_TitoloBreve(C_ProgettoRendiconto)
         Else
 
-            C_progetto_Crendiconto_C = 0
+            C_ProgettoRendiconto = 0
         End If
         ' Cleared first, so an empty column cannot leave an earlier contact in place.
         C_Contatto = 0
@@ -136,7 +136,7 @@ Partial Friend Class TransfersHQCambiaValutaIECorr
                 C_progetto_Crendiconto_C = 0
             End If
             If Not IsNt(rs_Temp.Fields("idsede").Value) Then C_SedeCompetenza_C = rs_Temp.Fields("idsede").Value
-            If Not IsNt(rs_Temp.Fields("IdSedeAmm").Value) Then C_SedeAmm1 = rs_Temp.Fields("IdSedeAmm").Value
+            If Not IsNt(rs_Temp.Fields("IdSedeAmm").Value) Then C_SedeAmm1 = rs_Temp.Fields("IdSedeAmm").Value Else C_SedeAmm1 = 0
             If Not IsNt(rs_Temp.Fields("ValutaCaricata").Value) Then C_ValutaC = rs_Temp.Fields("ValutaCaricata").Value Else C_ValutaC = 0
             If Not IsNt(rs_Temp.Fields("NetTransferred").Value) Then CambiatiInforEuro.Text = FormatNumber(rs_Temp.Fields("NetTransferred").Value, 2)
             If Not IsNt(rs_Temp.Fields("NetTransferred").Value) Then received.Text = FormatNumber(rs_Temp.Fields("NetTransferred").Value, 2)
@@ -175,7 +175,7 @@ Partial Friend Class TransfersHQCambiaValutaIECorr
             DCBanca1.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_contobanca)
             DcSpese.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_ContoSpese_C)
             DcDCambio.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_ContoDiffC)
-            If Not IsNt(C_SedeAmm) Then ComboSedeAmm1.Text = CaricaValore("elencosedi", "città", "idsede", C_SedeAmm1)
+            If Not IsNt(C_SedeAmm1) Then ComboSedeAmm1.Text = CaricaValore("elencosedi", "città", "idsede", C_SedeAmm1)
             If Not IsNt(C_SedeCompetenza_C) Then ComboSede1.Text = CaricaValore("elencosedi", "città", "idsede", C_SedeCompetenza_C)
 
             If Not IsNt(C_ValutaC) Then DataCombo2.Text = CaricaValore("valute", "descrizione", "id", C_ValutaC)
