@@ -254,9 +254,9 @@ ErrDataCombo1:
 		End If
 
 		With rrcd1
-			' From here on any failing field assignment is skipped, e.g. a non-numeric exchange
-			' rate makes CDbl fail and that field is not written.
-			On Error Resume Next
+			' From here on any failure, e.g. a non-numeric exchange rate making CDbl fail, stops
+			' the save and is shown in a message box.
+			On Error GoTo ErrSalvataggio
 			.Fields("Iddate").Value = Me.Iddate.Text
 
 			' Gross and net hold the same figure because transfer charges are always saved as
@@ -317,6 +317,15 @@ ErrDataCombo1:
 
 		' Marks that a save has completed.
 		salvataggio_pn = True
+
+		Exit Sub
+ErrSalvataggio:
+		MsgBox(Err.Description)
+		Resume ChiudiSalvataggio
+ChiudiSalvataggio:
+		On Error Resume Next
+		rrcd1.CancelUpdate()
+		Call Close_rrcd()
 
 	End Sub
 
