@@ -327,10 +327,10 @@ Partial Friend Class TransfersHQCambiaValutaIECorr
 			Bankcharges.Text = "0,00"
 		End If
 		
-		If Not IsNothing.IsNt(CambiatiInforEuro.Text) Then
+		If Not IsNothing.IsNt(CambiatiInforEuro.Text) AndAlso IsNumeric(CambiatiInforEuro.Text) AndAlso IsNumeric(Grossbirr.Text) AndAlso CDbl(CambiatiInforEuro.Text) <> 0 Then
 			' The rate is recomputed when leaving bank charges, rounded to 6 decimals, so it
-			' matches the latest gross amount and euro value. If CambiatiInforEuro is empty, the
-			' rate is 1.
+			' matches the latest gross amount and euro value. If CambiatiInforEuro or Grossbirr is
+			' not a usable number, the rate is 1.
 			xRate_C = Math.Round(Grossbirr.Text / CambiatiInforEuro.Text, 6)
 			ExchangeRate_C.Text = FormatNumber(xRate_C, 6)
 		Else
@@ -347,7 +347,7 @@ Partial Friend Class TransfersHQCambiaValutaIECorr
         Dim Outvalue As Double
         Dim strValuta As String
 
-        On Error Resume Next
+        On Error GoTo ErrCambio
 
             ' F10 (121) with no modifier fills the euro value by converting Grossbirr at the
             ' Iddate rate, then updates the difference.
@@ -359,6 +359,8 @@ Partial Friend Class TransfersHQCambiaValutaIECorr
                 DiffCambioCambiati.Text = FormatNumber((NetTransferred.Text + 0 - (CambiatiInforEuro.Text + 0)), 2)
 
             End If
+        Exit Sub
+ErrCambio:
 
 	End Sub
 	
