@@ -14,7 +14,7 @@ Partial Friend Class TransfersHQCambiaValutaIECorr
     Private Sub Command1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command1.Click
         Dim C_DataFattura As Date
         Dim DataAttuale As Date
-        On Error Resume Next
+        On Error GoTo Condlerr
         'diamo per scontato che non serve fare l' aggiornamento di progetto questo dovrebbe esserle costante
         If IsDate(Iddate.Text) = False Then
             MsgBox(S_WrongDate, MsgBoxStyle.Critical)
@@ -23,7 +23,7 @@ Partial Friend Class TransfersHQCambiaValutaIECorr
         End If
 
 
-        If IsNt(C_ContoDiffC) = False And IsNt(DiffCambioCambiati.Text) = False Then
+        If IsNt(C_ContoDiffC) = True And IsNt(DiffCambioCambiati.Text) = False Then
             DcDCambio.Focus()
             Exit Sub
         End If
@@ -174,10 +174,15 @@ Partial Friend Class TransfersHQCambiaValutaIECorr
         End If
         'muove la causale se c'è
         sql = "delete  from partitadoppia"
-        sql = sql & vbCrLf & " where ("
-        sql = sql & vbCrLf & " numerotransazione = " & Numerotransazione_C.Text
-        sql = sql & vbCrLf & " or"
-        sql = sql & vbCrLf & " numerotransazione = " & Numerotransazione_S.Text
+        sql = sql & vbCrLf & " where (1 = 0"
+        If IsNt(Numerotransazione_C.Text) = False Then
+            sql = sql & vbCrLf & " or"
+            sql = sql & vbCrLf & " numerotransazione = " & Numerotransazione_C.Text
+        End If
+        If IsNt(Numerotransazione_S.Text) = False Then
+            sql = sql & vbCrLf & " or"
+            sql = sql & vbCrLf & " numerotransazione = " & Numerotransazione_S.Text
+        End If
 
         If IsNt(NumeroTransazioneGcC.Text) = False Then
             sql = sql & vbCrLf & " or"
@@ -214,7 +219,7 @@ Partial Friend Class TransfersHQCambiaValutaIECorr
         If Not IsNt(DiffCambioCambiati.Text) Then
             Aggiorna_LggDiffCambi()
         Else
-            If Not IsNt(Numerotransazione_D) Then
+            If Not IsNt(Numerotransazione_D.Text) Then
                 EseguiSqlComm("delete from partitadoppia where idsede = " & Sede_Passaggio & " and numerotransazione =" & Numerotransazione_D.Text)
             End If
         End If
