@@ -38,7 +38,7 @@ Partial Friend Class TransfersHQCambiaValutaIECorr
 		If IsNothing.IsNt(NetTransferred.Text) = False Then
 			' The difference is the net transferred minus the exchanged amount, to 2 places; for
 			' example 52.30 - 50 gives 2.30.
-			DiffCambioCambiati.Text = FormatNumber((CDbl(NetTransferred.Text) + 0) - (CDbl(CambiatiInforEuro.Text) + 0), 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
+			DiffCambioCambiati.Text = FormatNumber((CDbl(NetTransferred.Text) + 0) - (If(IsNothing.IsNt(CambiatiInforEuro.Text), 0, CDbl(CambiatiInforEuro.Text)) + 0), 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
 		Else
 			DiffCambioCambiati.Text = FormatNumber(0, 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
 		End If
@@ -55,7 +55,7 @@ Partial Friend Class TransfersHQCambiaValutaIECorr
 		If KeyAscii = 13 Or KeyAscii = 9 Then
 			eventArgs.Handled = True
 			
-			If IsNumeric(DiffCambioCambiati.Text) Then
+			If IsNumeric(DiffCambioCambiati.Text) Or IsNothing.IsNt(DiffCambioCambiati.Text) Then
 				If IsNothing.IsNt(DiffCambioCambiati.Text) Then
 					DiffCambioCambiati.Text = FormatNumber(0, 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
 				Else
