@@ -23,7 +23,7 @@ Partial Friend Class TransfersHQCambiaValutaIECorr
         'Controllo sulle date        =================
         'Prima di verificare se la data sia valida in generale verifichiamo che la data non sia stata modificata e non sia entrata nel definito  è quello che faremo qua
         'In questo caso come unica data utilizzabile è quella della data definitivo
-        On Error Resume Next
+        On Error GoTo ERRORE
 
         ' When DataDefinitivaLeggi rejects the date, no message is shown here and nothing is
         ' written; focus just returns to the date box.
@@ -151,6 +151,7 @@ Partial Friend Class TransfersHQCambiaValutaIECorr
         rrcd4.Fields("IsoValuta").Value = F_ValutaIso(F_ValutaReport(rrcd4.Fields("idprogettorendiconto").Value))
         ' TassoCambio holds the reciprocal of the reporting rate, e.g. 0.8 is stored as 1.25.
         rrcd4.Fields("TassoCambio").Value = 1 / (F_TassoRendiconto(StringaValuta(rrcd4.Fields("IdValuta").Value), rrcd4.Fields("DataReport").Value, rrcd4.Fields("idprogettorendiconto").Value))
+        On Error GoTo ERRORE
         rrcd4.Update()
 
         rrcd4.AddNew()
@@ -223,6 +224,7 @@ Partial Friend Class TransfersHQCambiaValutaIECorr
         rrcd4.Fields("AvereRendiconto").Value = rrcd4.Fields("importoprelievi").Value * F_TassoRendiconto(StringaValuta(rrcd4.Fields("IdValuta").Value), rrcd4.Fields("DataReport").Value, rrcd4.Fields("idprogettorendiconto").Value)
         rrcd4.Fields("IsoValuta").Value = F_ValutaIso(F_ValutaReport(rrcd4.Fields("idprogettorendiconto").Value))
         rrcd4.Fields("TassoCambio").Value = 1 / (F_TassoRendiconto(StringaValuta(rrcd4.Fields("IdValuta").Value), rrcd4.Fields("DataReport").Value, rrcd4.Fields("idprogettorendiconto").Value))
+        On Error GoTo ERRORE
         rrcd4.Update()
 
 
@@ -233,7 +235,12 @@ ERRORI:
         rrcd4.Close()
         P_AggiornaLoco(Corrente, Sede_Passaggio)
         Exit Sub
+ERRORE:
         MsgBox(Err.Description)
-        Resume ERRORI
+        Resume ANNULLA
+ANNULLA:
+        On Error Resume Next
+        rrcd4.CancelUpdate()
+        rrcd4.Close()
     End Sub
 End Class
