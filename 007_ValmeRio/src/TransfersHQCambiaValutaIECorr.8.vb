@@ -18,7 +18,7 @@ Partial Friend Class TransfersHQCambiaValutaIECorr
 			C_SedeCompetenza_C = Funzioni.Sede_progetto(C_progetto_Crendiconto_C)
 		End If
 		
-		On Error Resume Next
+		On Error GoTo ERR_Renamed
 		
 		If IsNumeric(DiffCambioCambiati.Text) = False Then Exit Sub
 		
@@ -65,13 +65,13 @@ Partial Friend Class TransfersHQCambiaValutaIECorr
 				' again replaces the pair instead of adding a second one.
 				Numerotransazione = CDbl(Numerotransazione_D.Text)
 				Sede_PassaggioT = Sede_Passaggio
-				sql = "delete from partitadoppia where numerotransazione = " & Numerotransazione & " and idsede = " & Sede_PassaggioT
+				sql = "delete from partitadoppia where numerotransazione = " & Numerotransazione & " and idsede = " & Sede_PassaggioT & " and description = 'Differenze cambio'"
 				cn.Execute(sql)
 			End If
 			
 			
 			' The recordset is opened on this number and office so that AddNew rows land under the
-			' same key. After the delete above, it holds no earlier rows.
+			' same key. After the delete above, it holds no earlier exchange-difference rows.
 			TblOutput = "select * from partitadoppia where numerotransazione = " & Numerotransazione & " and idsede = " & Sede_PassaggioT
 			
 			
@@ -154,7 +154,7 @@ Partial Friend Class TransfersHQCambiaValutaIECorr
 			rrcd4.Fields("IdSedeAmm").Value = C_SedeAmm1
 			
 			
-			On Error Resume Next
+			On Error GoTo ERR_Renamed
 			
 			rrcd4.Fields("DValuta").Value = 0
 			rrcd4.Fields("AValuta").Value = 0
@@ -262,7 +262,7 @@ Partial Friend Class TransfersHQCambiaValutaIECorr
 			rrcd4.Fields("IdSedeAmm").Value = C_SedeAmm1
 			
 			
-			On Error Resume Next
+			On Error GoTo ERR_Renamed
 			
 			rrcd4.Fields("DValuta").Value = 0
 			rrcd4.Fields("AValuta").Value = 0
@@ -310,7 +310,11 @@ L0:
 		
 ERR_Renamed: 
 		MsgBox(Err.Description)
-		Resume L0
+		Resume ANNULLA
+ANNULLA:
+		On Error Resume Next
+		rrcd4.CancelUpdate()
+		rrcd4.Close()
 		
 	End Sub
 	
