@@ -231,7 +231,7 @@ Partial Friend Class TransfersHQCambiaValutaIECorr
         If Not LCase(Nome_Azienda) Like "emergency" Then
             TblInput = TblInput & " (conti.idmastro = 4 "
         Else
-            TblInput = TblInput & " gruppicoge.budgetitem like '050.030%'"
+            TblInput = TblInput & " (gruppicoge.budgetitem like '050.030%'"
         End If
 
         TblInput = TblInput & " and conti.idprogetto = 10000001"
@@ -280,7 +280,7 @@ Partial Friend Class TransfersHQCambiaValutaIECorr
         If Not LCase(Nome_Azienda) Like "emergency" Then
             TblInput = TblInput & " (conti.idmastro = 4"
         Else
-            TblInput = TblInput & " gruppicoge.budgetitem like '050.030%'"
+            TblInput = TblInput & " (gruppicoge.budgetitem like '050.030%'"
         End If
         TblInput = TblInput & " and conti.idprogetto = 10000001"
         TblInput = TblInput & " and not conti.contoreport like '%.0'"
