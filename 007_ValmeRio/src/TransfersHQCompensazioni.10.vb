@@ -17,7 +17,7 @@ Partial Friend Class TransfersHQCompensazioni
         End If
 
 
-        On Error Resume Next
+        On Error GoTo errata
 
 
         Id_Progetto = C_progetto_Crendiconto_C
@@ -85,7 +85,7 @@ Partial Friend Class TransfersHQCompensazioni
             C_SedeAmm1 = C_SedeCompetenza_C
         End If
         rrcd4("IdSedeAmm").Value = C_SedeAmm1
-        On Error Resume Next
+        On Error GoTo errata
         rrcd4("DValuta").Value = 0
         rrcd4("AValuta").Value = 0
         ' IdValuta was set to 1001 just above, so the local-currency amounts always end up equal
@@ -159,7 +159,7 @@ Partial Friend Class TransfersHQCompensazioni
             C_SedeAmm1 = C_SedeCompetenza_C
         End If
         rrcd4("IdSedeAmm").Value = C_SedeAmm1
-        On Error Resume Next
+        On Error GoTo errata
         rrcd4("DValuta").Value = 0
         rrcd4("AValuta").Value = 0
         If rrcd4("IdValuta").Value = 1001 Then
@@ -185,8 +185,14 @@ L0:
         Exit Sub
 
 errata:
-        MsgBox(Err.Description)
-        Resume L0
+        ' The error goes back to Command1_Click, which shows it and stops the remaining postings.
+        Dim nErrDiff As Integer = Err.Number
+        Dim sErrDiff As String = Err.Description
+        If rrcd4.State = ADODB.ObjectStateEnum.adStateOpen Then
+            If rrcd4.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
+            rrcd4.Close()
+        End If
+        Err.Raise(nErrDiff, , sErrDiff)
 
     End Sub
     ''' <summary>
