@@ -34,7 +34,7 @@ Partial Friend Class TransfersHQCompensazioni
 		If IsNumeric(NetTransferred.Text) = False Then
 			NetTransferred.Text = "0,00"
 		End If
-		If IsNothing.IsNt(NetTransferred.Text) = False Then
+		If IsNumeric(CambiatiInforEuro.Text) AndAlso CDbl(CambiatiInforEuro.Text) <> 0 Then
 			' The rate is local amount per euro, rounded to 6 places. For example, 5500 / 100 =
 			' 55.000000.
 			xRate_C = Math.Round(CDbl(Grossbirr.Text) / CDbl(CambiatiInforEuro.Text), 6)
@@ -108,9 +108,9 @@ EventExitSub:
 		rrcd1.AddNew()
 		rrcd1.Fields("IdSede1").Value = Id_SedeGlobale
 		With rrcd1
-			' From here on, a field that fails to convert is skipped and the remaining fields and
-			' the Update still run.
-			On Error Resume Next
+			' From here on, a field that fails to convert cancels the new row and the error is
+			' passed back to the caller.
+			On Error GoTo ErroreSalva
 			.Fields("Iddate").Value = Iddate.Text
 			.Fields("grossTransferred").Value = CDbl(NetTransferred.Text) + 0
 			.Fields("Transfercharges").Value = 0
@@ -148,11 +148,19 @@ EventExitSub:
 			.Fields("IdProgettoAdmin").Value = C_Contatto
 		End With
 		rrcd1.Update()
+		On Error GoTo 0
 		Close_rrcd()
 		' Runs after Update so the new row already has its IdAutonumber. Only rows with a null ID
 		' are touched, so IDs that are already set stay as they are. For example, idsede1 = 3 and
 		' IdAutonumber = 42 give ID = 30000042.
 		cn.Execute("Update Transfershq set ID = idsede1 * 10000000  + IdAutonumber  where id is null")
+		Exit Sub
+ErroreSalva:
+		Dim nErrSalva As Integer = Err.Number
+		Dim sErrSalva As String = Err.Description
+		rrcd1.CancelUpdate()
+		Close_rrcd()
+		Err.Raise(nErrSalva, , sErrSalva)
 		
 	End Sub
 	
@@ -212,7 +220,7 @@ EventExitSub:
 		If LCase(Nome_Azienda) Like "emergency" = False Then
 			TblInput = TblInput & " (conti.idmastro = 4 "
 		Else
-			TblInput = TblInput & " gruppicoge.budgetitem like '050.030%'"
+			TblInput = TblInput & " (gruppicoge.budgetitem like '050.030%'"
 		End If
 		TblInput = TblInput & " and conti.idprogetto = 10000001"
 		TblInput = TblInput & " and not conti.contoreport like '%.0'"
@@ -263,7 +271,7 @@ EventExitSub:
 		If LCase(Nome_Azienda) Like "emergency" = False Then
 			TblInput = TblInput & " (conti.idmastro = 4"
 		Else
-			TblInput = TblInput & " gruppicoge.budgetitem like '050.030%'"
+			TblInput = TblInput & " (gruppicoge.budgetitem like '050.030%'"
 		End If
 		TblInput = TblInput & " and conti.idprogetto = 10000001"
 		TblInput = TblInput & " and not conti.contoreport like '%.0'"
