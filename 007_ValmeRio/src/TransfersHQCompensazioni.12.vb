@@ -350,7 +350,7 @@ Lbl_ErrorHandler:
             ' example, 1500 / 1000 gives 1.500000.
             ExchangeRate.Text = FormatNumber(System.Math.Round(CDbl(AmountInCurrency.Text) / CDbl(NetTransferred.Text), 6), 6)
         Else
-            ExchangeRate_C.Text = FormatNumber(1, 6)
+            ExchangeRate.Text = FormatNumber(1, 6)
 
         End If
 
@@ -417,8 +417,8 @@ Lbl_ErrorHandler:
     End Sub
 
     Private Sub Received_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles received.Leave
-        ' Leaving the field always leaves a 2-place number, and a blank becomes 0.
-        If Not IsNothing.IsNt(received.Text) Then
+        ' Leaving the field always leaves a 2-place number, and a blank or non-numeric entry becomes 0.
+        If Not IsNothing.IsNt(received.Text) And IsNumeric(received.Text) Then
             received.Text = FormatNumber(received.Text, 2)
         Else
             received.Text = FormatNumber(0, 2)
