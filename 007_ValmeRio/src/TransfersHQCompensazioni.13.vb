@@ -18,7 +18,7 @@ If C_ValutaC = 1001 Then ExchangeRate_C.Text = 1
 
 ' Adding 0 forces numeric arithmetic on the text values. For example, gross 1000 and charges 25
 ' give received 975.
-received.Text = Grossbirr.Text + 0 - (Bankcharges.Text + 0)
+received.Text = Grossbirr.Text + 0 - If(IsNt(Bankcharges.Text), 0, Bankcharges.Text + 0)
 ' Received is converted by dividing by the rate. With received 975, rate 50 and transferred 20.00,
 ' C_received is 19.50 and C_bank is 0.50.
 C_received = (received.Text) / ExchangeRate_C.Text
@@ -41,6 +41,7 @@ Numerotransazione_C.Text = N
 ' The recordset is opened only as an updatable target for AddNew. The rows it returns are not
 ' read.
 TblOutput = "select * from partitadoppia where idtransazione =0"
+On Error GoTo Err1
 rrcd4.Open(TblOutput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 rrcd4.AddNew()
 rrcd4.Fields("idprogetto").Value = 10000001
@@ -260,8 +261,15 @@ L0:
 Close_rrcd()
 Exit Sub
 Err1:
-MsgBox(Err.Description)
-Resume L0
+' The pending row is dropped so that Close_rrcd can close rrcd4, and the error goes back to
+' Command1_Click, which shows it and stops the remaining postings.
+Dim nErrCarica As Integer = Err.Number
+Dim sErrCarica As String = Err.Description
+If rrcd4.State = ADODB.ObjectStateEnum.adStateOpen Then
+If rrcd4.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
+End If
+Close_rrcd()
+Err.Raise(nErrCarica, , sErrCarica)
 End Sub
 
 
