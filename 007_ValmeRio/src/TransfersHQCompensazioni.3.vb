@@ -71,9 +71,9 @@ Partial Friend Class TransfersHQCompensazioni
         rrcd1.Open(TblInput, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         rrcd1.AddNew()
         With rrcd1
-            ' From here on, a field assignment that fails is skipped and the remaining fields are
-            ' still set.
-            On Error Resume Next
+            ' From here on, any failure abandons the new row and is passed back to Command1_Click,
+            ' which shows it and stops the remaining postings.
+            On Error GoTo ErroreSalvataggio
             .Fields("Iddate").Value = Iddate.Text
             ' Transfer charges are zero, so gross and net both take the same entered amount.
             .Fields("grossTransferred").Value = NetTransferred.Text
@@ -115,5 +115,14 @@ Partial Friend Class TransfersHQCompensazioni
         ' Runs after the save because IdAutonumber exists only then. It sets every row with a null
         ' ID, e.g. office 3 and autonumber 42 give 30000042.
         cn.Execute("Update Transfershq set ID = " & Id_SedeGlobale * 10000000.0 & " + IdAutonumber  where id is null")
+        Exit Sub
+ErroreSalvataggio:
+        Dim nErrSalva As Integer = Err.Number
+        Dim sErrSalva As String = Err.Description
+        If rrcd1.State <> ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            Close_rrcd()
+        End If
+        Err.Raise(nErrSalva, , sErrSalva)
     End Sub
 End Class
