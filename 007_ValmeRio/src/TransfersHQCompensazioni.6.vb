@@ -93,7 +93,7 @@ Partial Friend Class TransfersHQCompensazioni
             Bankcharges.Text = "0,00"
         End If
 
-        If Not IsNothing.IsNt(CambiatiInforEuro.Text) Then
+        If IsNumeric(CambiatiInforEuro.Text) And IsNumeric(Grossbirr.Text) Then
             ' Rate is gross over converted, rounded to 6 places: 1000 / 25 gives 40.000000. Both
             ' fields must hold numbers here.
             xRate_C = Math.Round(CDbl(Grossbirr.Text) / CDbl(CambiatiInforEuro.Text), 6)
@@ -390,7 +390,7 @@ Partial Friend Class TransfersHQCompensazioni
         Else
             If IsNothing.IsNt(C_SedeC) Then
                 C_SedeC = Id_SedeGlobale
-                If IsNothing.IsNt(C_SedeC) Then
+                If IsNothing.IsNt(C_SedeAmm) And Not IsNothing.IsNt(C_SedeC) Then
                     C_SedeAmm = C_SedeC
                 End If
             End If
