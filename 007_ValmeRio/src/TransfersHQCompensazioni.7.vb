@@ -76,8 +76,8 @@ Partial Friend Class TransfersHQCompensazioni
 
     Private Sub Command1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command1.Click
 
-        ' Errors never stop the sequence: a failing statement is skipped and the remaining
-        ' postings and the link record still run.
+        ' During the checks a failing statement is skipped; once the postings start, the first
+        ' error goes to the handler below.
         On Error Resume Next
         Condizione = ""
 
@@ -229,14 +229,15 @@ Partial Friend Class TransfersHQCompensazioni
         ' The amounts are negated only for the outgoing entries. For example, 1.500,00 becomes
         ' -1.500,00 for the two steps below and is restored before the incoming steps. Moving or
         ' dropping either flip posts the wrong sign.
-        AmountInCurrency.Text = FormatNumber(AmountInCurrency.Text * -1, 2)
-        NetTransferred.Text = FormatNumber(NetTransferred.Text * -1, 2)
-
         If Not IsNumeric(C_ValutaC) Or Not IsNumeric(C_ValutaSC) Then
 
             MsgBox(S_SelCurr, MsgBoxStyle.OkOnly) 'Seleziona le prime due valute e poi riprova
             Exit Sub
         End If
+
+        On Error GoTo errore
+        AmountInCurrency.Text = FormatNumber(AmountInCurrency.Text * -1, 2)
+        NetTransferred.Text = FormatNumber(NetTransferred.Text * -1, 2)
 
         AggLgg_CambioScarica()   'scarica saldo incasso e scarico importi
         Salva_Scarica()
