@@ -15,7 +15,7 @@ Partial Friend Class TransfersHQCompensazioni
 		If Not IsNothing.IsNt(C_ProgettoRendiconto) And C_ProgettoRendiconto > 10000001 Then
 			C_SedeC = Sede_progetto(C_ProgettoRendiconto)
 		End If
-		On Error Resume Next
+		On Error GoTo MakeErr
 		Id_Progetto = C_ProgettoRendiconto
 
 		' A date rejected here only returns focus to the date box. The next check also shows a
@@ -117,7 +117,7 @@ Partial Friend Class TransfersHQCompensazioni
 			C_SedeAmm = C_SedeC
 		End If
 		rrcd4.Fields("IdSedeAmm").Value = C_SedeAmm
-		On Error Resume Next
+		On Error GoTo MakeErr
 		rrcd4.Fields("DValuta").Value = 0
 		rrcd4.Fields("AValuta").Value = 0
 		If rrcd4.Fields("IdValuta").Value = 1001 Then
@@ -202,7 +202,7 @@ Partial Friend Class TransfersHQCompensazioni
 			C_SedeAmm = C_SedeC
 		End If
 		rrcd4.Fields("IdSedeAmm").Value = C_SedeAmm
-		On Error Resume Next
+		On Error GoTo MakeErr
 		rrcd4.Fields("DValuta").Value = 0
 		rrcd4.Fields("AValuta").Value = 0
 		If rrcd4.Fields("IdValuta").Value = 1001 Then
@@ -225,8 +225,14 @@ Partial Friend Class TransfersHQCompensazioni
 L0:
 		Exit Sub
 MakeErr:
-		MsgBox(Err.Description)
-		Resume L0
+		' The error goes back to Command1_Click, which shows it and stops the remaining postings.
+		Dim nErrScarica As Integer = Err.Number
+		Dim sErrScarica As String = Err.Description
+		If rrcd4.State = ADODB.ObjectStateEnum.adStateOpen Then
+			If rrcd4.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
+			rrcd4.Close()
+		End If
+		Err.Raise(nErrScarica, , sErrScarica)
 	End Sub
 
 
