@@ -13,7 +13,7 @@ Partial Class TransfersHQCompensazioniCorr
         If C_ValutaC = 1001 Then ExchangeRate_C.Text = 1
         ' Net local amount equals gross minus bank charges. For example, gross 10000 and charges
         ' 150 give 9850.
-        received.Text = CDbl(grossbirr.Text) + 0 - (CDbl(Bankcharges.Text) + 0)
+        received.Text = CDbl(grossbirr.Text) + 0 - (If(IsNt(Bankcharges.Text), 0, CDbl(Bankcharges.Text)) + 0)
         ' Converts the net amount at the entered rate. For example, 9850 / 50 = 197.00 after
         ' rounding.
         C_received = CDbl(received.Text) / CDbl(ExchangeRate_C.Text)
@@ -138,9 +138,9 @@ Partial Class TransfersHQCompensazioniCorr
         rrcd4.Fields("eurodepositi").Value = 0
         rrcd4.Fields("europrelievi").Value = 0
         rrcd4.Fields("importodepositi").Value = received.Text
-        ' The payment line books the full transferred amount in report currency, while its local
-        ' deposit is the net received amount.
-        rrcd4.Fields("eurodepositi").Value = C_Transferred
+        ' The payment line books the net received amount in report currency, matching its local
+        ' deposit of the net received amount.
+        rrcd4.Fields("eurodepositi").Value = C_received
         rrcd4.Fields("europrelievi").Value = 0
         If rrcd4.Fields("importodepositi").Value < 0 Then
             rrcd4.Fields("importoprelievi").Value = rrcd4.Fields("importodepositi").Value * -1
