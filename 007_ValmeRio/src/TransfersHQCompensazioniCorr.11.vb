@@ -13,10 +13,10 @@ Partial Friend Class TransfersHQCompensazioniCorr
         Dim Passaggio, Sede_Passaggio As Double
         ' Nothing is posted when both sides report to the same project.
         If C_progetto_Crendiconto_C = C_ProgettoRendiconto Then Exit Sub
-        ' From here on, a runtime error skips only the failing statement and execution continues.
-        ' A failed lookup or assignment leaves the earlier value in place, and the later rows are
-        ' still built.
-        On Error Resume Next
+        ' From here on, a runtime error jumps to the handler at the end, which closes the
+        ' recordsets and passes it back to Command1_Click. No later rows are built and the ledger
+        ' refresh does not run.
+        On Error GoTo ERRORE
         ' The account read from row id = 1 is the counterpart to the transit account in all four
         ' rows.
         rrcd0.Open("SELECT  idconto, IDConto1 From TabellaContiUtiliTransfersHq where id = 1 ", cn, 3, 3)
@@ -114,9 +114,9 @@ Partial Friend Class TransfersHQCompensazioniCorr
         ' C_SedeAmm1 is filled only when it is empty, from the first row's office, and the second
         ' row then reuses the same value.
         If IsNothing.IsNt(C_SedeAmm1) Then C_SedeAmm1 = rrcd4("IdSedeCompetenza").Value
-        On Error Resume Next
+        On Error GoTo ERRORE
         rrcd4("IdSedeAmm").Value = C_SedeAmm1
-        On Error Resume Next
+        On Error GoTo ERRORE
         rrcd4("DValuta").Value = 0
         rrcd4("AValuta").Value = 0
 
@@ -198,7 +198,7 @@ Partial Friend Class TransfersHQCompensazioniCorr
         End If
         If IsNothing.IsNt(C_SedeAmm1) Then C_SedeAmm1 = rrcd4("IdSedeCompetenza").Value
         rrcd4("IdSedeAmm").Value = C_SedeAmm1
-        On Error Resume Next
+        On Error GoTo ERRORE
         rrcd4("DValuta").Value = 0
         rrcd4("AValuta").Value = 0
 
@@ -288,10 +288,10 @@ Partial Friend Class TransfersHQCompensazioniCorr
         Else
             rrcd4("IdSedeCompetenza").Value = C_SedeC
         End If
-        On Error Resume Next
+        On Error GoTo ERRORE
         If IsNothing.IsNt(C_SedeAmm) Then C_SedeAmm = rrcd4("IdSedeCompetenza").Value
         rrcd4("IdSedeAmm").Value = C_SedeAmm
-        On Error Resume Next
+        On Error GoTo ERRORE
         rrcd4("DValuta").Value = 0
         rrcd4("AValuta").Value = 0
         If rrcd4("IdValuta").Value = 1001 Then rrcd4("importodepositi").Value = rrcd4("eurodepositi").Value : rrcd4("importoprelievi").Value = rrcd4("europrelievi").Value
@@ -369,7 +369,7 @@ Partial Friend Class TransfersHQCompensazioniCorr
         End If
         If IsNothing.IsNt(C_SedeAmm) Then C_SedeAmm = rrcd4("IdSedeCompetenza").Value
         rrcd4("IdSedeAmm").Value = C_SedeAmm
-        On Error Resume Next
+        On Error GoTo ERRORE
         rrcd4("DValuta").Value = 0
         rrcd4("AValuta").Value = 0
 
@@ -391,8 +391,14 @@ LABELERRORE:
         Call Close_rrcd()
 
         Exit Sub
-        MsgBox(Err.Description)
-        Resume LABELERRORE
+ERRORE:
+        Dim nErrSede As Integer = Err.Number
+        Dim sErrSede As String = Err.Description
+        If rrcd4.State = ADODB.ObjectStateEnum.adStateOpen Then
+            If rrcd4.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
+        End If
+        Call Close_rrcd()
+        Err.Raise(nErrSede, , sErrSede)
 
     End Sub
 
