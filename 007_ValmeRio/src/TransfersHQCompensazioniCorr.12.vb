@@ -32,7 +32,7 @@ Partial Friend Class TransfersHQCompensazioniCorr
     Private Sub SalvaRiga()
         If IsNt(Numerotransazione_C.Text) Then Exit Sub
         If IsNt(Sede_Passaggio) Then
-            Sede_Passaggio = Sede_Passaggio
+            Sede_Passaggio = Id_SedeGlobale
         End If
 
         If IsNt(ExchangeRate_C.Text) Then Exit Sub
@@ -89,7 +89,7 @@ Partial Friend Class TransfersHQCompensazioniCorr
             End If
             ' A negative deposit is stored as a positive withdrawal, e.g. -200 deposit becomes 200
             ' withdrawal.
-            If .Fields("importodepositi").Value < 0 Then
+            If .Fields("importodepositi").Value < 0 Or (C_ValutaC = 1001 And .Fields("eurodepositi").Value < 0) Then
                 .Fields("importoprelievi").Value = .Fields("importodepositi").Value * (-1)
                 .Fields("europrelievi").Value = .Fields("eurodepositi").Value * (-1)
                 .Fields("importodepositi").Value = 0
@@ -119,7 +119,7 @@ Partial Friend Class TransfersHQCompensazioniCorr
         Dim costo As Decimal
         If IsNt(Numerotransazione_C.Text) Then Exit Sub
         If IsNt(Sede_Passaggio) Then
-            Sede_Passaggio = Sede_Passaggio
+            Sede_Passaggio = Id_SedeGlobale
         End If
 
         If IsNt(Bankcharges.Text) Then Exit Sub
@@ -171,7 +171,7 @@ wronqw:
             .Fields("europrelievi").Value = 0
             ' A negative charge moves to the withdrawal side and takes the form description
             ' instead of the fixed text.
-            If .Fields("importodepositi").Value < 0 Then
+            If .Fields("importodepositi").Value < 0 Or (C_ValutaC = 1001 And .Fields("eurodepositi").Value < 0) Then
                 .Fields("Description").Value = Descrizione.Text
                 .Fields("importoprelievi").Value = .Fields("importodepositi").Value * (-1)
                 .Fields("europrelievi").Value = .Fields("eurodepositi").Value * (-1)
