@@ -87,7 +87,7 @@ Partial Friend Class TransfersHQCompensazioniCorr
             C_ProgettoRendiconto = rs.Fields("idprogetto").Value
             DcProgetto.Text = StampaRicevuta.F_TitoloBreve(C_ProgettoRendiconto)
         Else
-            C_progetto_Crendiconto_C = 0
+            C_ProgettoRendiconto = 0
         End If
         ' Reset before reading, so a null IdProgettoAdmin leaves 0 and not the value from an
         ' earlier record.
@@ -126,7 +126,7 @@ Partial Friend Class TransfersHQCompensazioniCorr
             C_progetto_Crendiconto_C = 0
         End If
         If Not IsNt(rs.Fields("idsede").Value) Then C_SedeCompetenza_C = rs.Fields("idsede").Value
-        If Not IsNt(rs.Fields("IdSedeAmm").Value) Then C_SedeAmm1 = rs.Fields("IdSedeAmm").Value
+        If Not IsNt(rs.Fields("IdSedeAmm").Value) Then C_SedeAmm1 = rs.Fields("IdSedeAmm").Value Else C_SedeAmm1 = 0
         If Not IsNt(rs.Fields("ValutaCaricata").Value) Then C_ValutaC = rs.Fields("ValutaCaricata").Value Else C_ValutaC = 0
         If Not IsNt(rs.Fields("NetTransferred").Value) Then
             CambiatiInforEuro.Text = FormatNumber(rs.Fields("NetTransferred").Value, 2)
@@ -167,7 +167,7 @@ Partial Friend Class TransfersHQCompensazioniCorr
         DCBanca1.Text = CaricaValoriControlli.CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_contobanca)
         DcSpese.Text = CaricaValoriControlli.CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_ContoSpese_C)
         DcDCambio.Text = CaricaValoriControlli.CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_ContoDiffC)
-        If Not IsNt(C_SedeAmm) Then
+        If Not IsNt(C_SedeAmm1) Then
             ComboSedeAmm1.Text = CaricaValoriControlli.CaricaValore("elencosedi", "città", "idsede", C_SedeAmm1)
         End If
         If Not IsNt(C_SedeCompetenza_C) Then
