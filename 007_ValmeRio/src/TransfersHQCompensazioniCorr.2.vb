@@ -318,10 +318,11 @@ L0:
         End If
 
         With rrcd1
-            ' Stays active to the end of the procedure, so any field that can't be assigned keeps
-            ' its old value with no message. A non-numeric ExchangeRate, for example, makes CDbl
-            ' fail and the rate is skipped.
-            On Error Resume Next
+            ' Stays active to the end of the procedure, so any field that can't be assigned, or a
+            ' failed update, drops the row, leaves the save flag unset and goes back to
+            ' Command1_Click, which shows it. A non-numeric ExchangeRate, for example, makes CDbl
+            ' fail.
+            On Error GoTo ErrSalva
             .Fields("Iddate").Value = Iddate.Text
             ' Charges are always stored as 0, so the gross amount is the net amount and Received
             ' equals AmountInCurrency.
@@ -380,6 +381,16 @@ L0:
         cn.Execute("Update Transfershq set ID = " & Sede_Passaggio * 10000000.0# & " + IdAutonumber  where id is null")
 
         salvataggio_pn = True
+        Exit Sub
+ErrSalva:
+        Dim nErrSalva As Integer = Err.Number
+        Dim sErrSalva As String = Err.Description
+        salvataggio_pn = False
+        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+        End If
+        Call Close_rrcd()
+        Err.Raise(nErrSalva, , sErrSalva)
 
     End Sub
 
