@@ -172,7 +172,7 @@ Partial Friend Class TransfersHQCompensazioniCorr
             End If
         ElseIf IsNothing.IsNt(C_SedeC) Then
             C_SedeC = Sede_Passaggio
-            If IsNothing.IsNt(C_SedeC) Then
+            If IsNothing.IsNt(C_SedeAmm) And Not IsNothing.IsNt(C_SedeC) Then
                 C_SedeAmm = C_SedeC
             End If
         End If
