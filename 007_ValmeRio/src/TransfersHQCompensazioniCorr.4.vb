@@ -5,9 +5,8 @@ Partial Friend Class TransfersHQCompensazioniCorr
 	
 	Private Sub Command1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command1.Click
 		
-		' With this in effect, a runtime error does not stop the handler. Execution goes on with
-		' the next statement.
-		On Error Resume Next
+		' A runtime error jumps to ErrH, which shows the message and then closes the form.
+		On Error GoTo ErrH
         
         If Not IsDate(Iddate.Text) Then
             MsgBox(S_WrongDate, MsgBoxStyle.Critical)
@@ -320,7 +319,7 @@ Partial Friend Class TransfersHQCompensazioniCorr
                 sql = sql & vbCrLf & " numerotransazione3 = " & NumeroSql(Numerotransazione_S.Text)
                 
                 If IsNt(Sede_Passaggio) Then
-                    sql = sql & vbCrLf & " ) and idsede = " & Sede_Passaggio
+                    sql = sql & vbCrLf & " ) and idsede = " & Id_SedeGlobale
                 Else
                     
                     sql = sql & vbCrLf & " ) and idsede = " & Sede_Passaggio
