@@ -20,10 +20,9 @@ Partial Friend Class TransfersHQCompensazioniCorr
 
 
         'Controesmi
-        On Error Resume Next
+        On Error GoTo ErrDiffCambi
         ' A non-numeric difference leaves the postings untouched. After the next statement, a
-        ' failing statement is skipped rather than raised, so a row can still be saved with some
-        ' fields left unset.
+        ' failing statement stops the save and shows the error.
         If IsNumeric(DiffCambioCambiati.Text) = False Then Exit Sub
         ' In this branch nothing is written. The earlier posting is deleted only when its number
         ' differs from the C number and is numeric.
@@ -51,9 +50,9 @@ Partial Friend Class TransfersHQCompensazioniCorr
             Else
                 numtran1 = Numerotransazione_D.Text
                 Sede_PassaggioT = Sede_Passaggio
-                ' Existing rows for this number and office are deleted first, so saving again
+                ' Existing difference rows for this number and office are deleted first, so saving again
                 ' replaces the pair instead of adding another.
-                sql = "delete from partitadoppia where numerotransazione = " & numtran1 & " and idsede = " & Sede_PassaggioT
+                sql = "delete from partitadoppia where numerotransazione = " & numtran1 & " and idsede = " & Sede_PassaggioT & " and idconto in (" & C_ContoTransfers & ", " & C_ContoDiffC & ") and Description = 'Differenze cambio'"
                 cn.Execute(sql)
             End If
             TblOutput = "select * from partitadoppia where numerotransazione = " & numtran1 & " and idsede = " & Sede_PassaggioT
@@ -111,7 +110,7 @@ Partial Friend Class TransfersHQCompensazioniCorr
             ' value is kept for later saves.
             If IsNt(C_SedeAmm1) = True Then C_SedeAmm1 = C_SedeCompetenza_C
             rrcd4.Fields("IdSedeAmm").Value = C_SedeAmm1
-            On Error Resume Next
+            On Error GoTo ErrDiffCambi
             rrcd4.Fields("DValuta").Value = 0
             rrcd4.Fields("AValuta").Value = 0
             ' Only currency 1001 copies the euro amounts into the local amount columns. For other
@@ -179,7 +178,7 @@ Partial Friend Class TransfersHQCompensazioniCorr
             End If
             If IsNt(C_SedeAmm1) = True Then C_SedeAmm1 = C_SedeCompetenza_C
             rrcd4.Fields("IdSedeAmm").Value = C_SedeAmm1
-            On Error Resume Next
+            On Error GoTo ErrDiffCambi
             rrcd4.Fields("DValuta").Value = 0
             rrcd4.Fields("AValuta").Value = 0
             If rrcd4.Fields("IdValuta").Value = 1001 Then
@@ -201,8 +200,16 @@ Partial Friend Class TransfersHQCompensazioniCorr
             salvataggio_pn = True
 L0:
             Exit Sub
-            MsgBox(Err.Description)
-            Resume L0
+ErrDiffCambi:
+            ' The error goes back to Command1_Click, which shows it and stops the save.
+            Dim nErrDiff As Integer = Err.Number
+            Dim sErrDiff As String = Err.Description
+            salvataggio_pn = False
+            If rrcd4.State <> ADODB.ObjectStateEnum.adStateClosed Then
+                If rrcd4.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
+                rrcd4.Close()
+            End If
+            Err.Raise(nErrDiff, , sErrDiff)
         End If
     End Sub
 
