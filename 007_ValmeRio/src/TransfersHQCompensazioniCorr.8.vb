@@ -72,9 +72,9 @@ Partial Friend Class TransfersHQCompensazioniCorr
             NetTransferred.Text = "0,00"
         End If
 
-        If Not IsNt(NetTransferred.Text) Then
+        If Not IsNt(NetTransferred.Text) AndAlso CDbl(NetTransferred.Text) <> 0 Then
             ' The rate is gross over net, rounded to 6 places: grossbirr 5500 over NetTransferred
-            ' 100 gives 55,000000. An empty net amount gives a rate of 1.
+            ' 100 gives 55,000000. An empty or zero net amount gives a rate of 1.
             xRate_C = Math.Round(grossbirr.Text / NetTransferred.Text, 6)
             ExchangeRate_C.Text = FormatNumber(xRate_C, 6)
         Else
@@ -141,7 +141,7 @@ Partial Friend Class TransfersHQCompensazioniCorr
         adoAutonumber = New ADODB.Recordset
 
 
-        TblInput = "Select * from Transfershq where numerotransazione =" & CDbl(Numerotransazione_C.Text) & " and idsede1 = " & Sede_Passaggio
+        TblInput = "Select * from Transfershq where numerotransazione =" & If(Len(Trim(Numerotransazione_C.Text)) = 0, "NULL", CStr(CDbl(Numerotransazione_C.Text))) & " and idsede1 = " & Sede_Passaggio
         rrcd1.Open(TblInput, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
         ' An existing transfer with this number and site is rewritten in place; otherwise a new
@@ -152,9 +152,9 @@ Partial Friend Class TransfersHQCompensazioniCorr
         End If
 
         With rrcd1
-            ' From here a field that cannot take its value is skipped and the save goes on with
-            ' the rest.
-            On Error Resume Next
+            ' From here a field that cannot take its value stops the save, the pending changes are
+            ' cancelled and the error goes back to Command1_Click, which shows it.
+            On Error GoTo ErrSalva
             .Fields("Iddate").Value = Iddate.Text
             ' Column and control names do not match: grossTransferred takes NetTransferred, and
             ' NetTransferred takes CambiatiInforEuro. Adding 0 turns the text into a number before
@@ -207,6 +207,13 @@ Partial Friend Class TransfersHQCompensazioniCorr
         rrcd1.Update()
 
         Close_rrcd()
+        Exit Sub
+ErrSalva:
+        Dim nErrSalva As Integer = Err.Number
+        Dim sErrSalva As String = Err.Description
+        If rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+        Close_rrcd()
+        Err.Raise(nErrSalva, , sErrSalva)
     End Sub
 
     Private Sub Carica_Conti_C()
@@ -270,7 +277,7 @@ Partial Friend Class TransfersHQCompensazioniCorr
         If Not LCase(Nome_Azienda) Like "emergency" Then
             TblInput = TblInput & " (conti.idmastro = 4 "  'spese operative di base
         Else
-            TblInput = TblInput & " gruppicoge.budgetitem like '050.030%'" 'spese di struttura di base
+            TblInput = TblInput & " (gruppicoge.budgetitem like '050.030%'" 'spese di struttura di base
         End If
         TblInput = TblInput & " and conti.idprogetto = 10000001"
         TblInput = TblInput & " and not conti.contoreport like '%.0'"
@@ -326,7 +333,7 @@ Partial Friend Class TransfersHQCompensazioniCorr
         If Not LCase(Nome_Azienda) Like "emergency" Then
             TblInput = TblInput & " (conti.idmastro = 4"  'spese operative di base
         Else
-            TblInput = TblInput & " gruppicoge.budgetitem like '050.030%'" 'spese di struttura di base
+            TblInput = TblInput & " (gruppicoge.budgetitem like '050.030%'" 'spese di struttura di base
         End If
         TblInput = TblInput & " and conti.idprogetto = 10000001"
         TblInput = TblInput & " and not conti.contoreport like '%.0'"
