@@ -398,10 +398,10 @@ Partial Friend Class TransfersHQCompensazioniCorr
     Private Sub NetTransferred_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles NetTransferred.Leave
 
         ' The rate is recomputed on leave as well, so focus moved away by mouse still updates it.
-        If Not (IsNt(AmountInCurrency.Text)) And Not (IsNt(NetTransferred.Text)) Then
+        If Not (IsNt(AmountInCurrency.Text)) And Not (IsNt(NetTransferred.Text)) And IsNumeric(AmountInCurrency.Text) And IsNumeric(NetTransferred.Text) Then
             ExchangeRate.Text = FormatNumber(System.Math.Round(AmountInCurrency.Text / NetTransferred.Text, 6), 6)
         Else
-            ExchangeRate_C.Text = FormatNumber(0, 6)
+            ExchangeRate.Text = FormatNumber(0, 6)
 
         End If
     End Sub
@@ -467,8 +467,8 @@ Partial Friend Class TransfersHQCompensazioniCorr
     End Sub
 
     Private Sub Received_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles received.Leave
-        If Not (IsNt(received.Text)) Then
-            ' The field always leaves with a two-decimal number, and empty becomes 0.
+        If Not (IsNt(received.Text)) And IsNumeric(received.Text) Then
+            ' The field always leaves with a two-decimal number, and empty or non-numeric becomes 0.
             received.Text = FormatNumber(received.Text, 2)
         Else
             received.Text = FormatNumber(0, 2)
