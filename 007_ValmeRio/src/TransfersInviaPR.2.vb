@@ -5,7 +5,7 @@ Partial Friend Class TransfersInviaPR
         Dim NumTrans As Double
         Dim SedeTrans As Double
 
-        If Not IsNumeric(ExchangeRate.Text) Then Exit Sub
+        If Not IsNumeric(grossbirr.Text) OrElse Not IsNumeric(received.Text) OrElse Not IsNumeric(NetTransferred.Text) Then Exit Sub
         '
         If IsNt(C_progetto_Crendiconto_C) = False And C_progetto_Crendiconto_C > 10000001 Then C_SedeC = Sede_progetto(C_progetto_Crendiconto_C)
 
