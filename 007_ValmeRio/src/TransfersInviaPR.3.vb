@@ -407,6 +407,8 @@ acapo:
                     rrcd21.Close() ' il conto banca associato di default
                     If IsNt(C_ContoBanca_C) = False Then DCBanca1.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_ContoBanca_C)
                     DcDonor.Text = CaricaValore("contatti", "NomeSocietà + ' ' + Badge", "idcontatto", C_contatto)
+                Else
+                    rrcd21.Close()
                 End If
 
             Else
