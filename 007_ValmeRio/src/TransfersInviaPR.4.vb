@@ -346,7 +346,7 @@ Partial Friend Class TransfersInviaPR
         If Not IsNumeric(grossbirr.Text) Then
             grossbirr.Text = "0,00"
         End If
-        If Not IsNothing.IsNt(NetTransferred.Text) Then
+        If IsNumeric(NetTransferred.Text) AndAlso CDbl(NetTransferred.Text) <> 0 Then
             ' The rate is gross over net with six decimals, e.g. gross 1500000 and net 1000 give
             ' 1500,000000. It is recomputed each time the field is entered, overwriting any typed
             ' value.
