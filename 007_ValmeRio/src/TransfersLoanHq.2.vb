@@ -58,6 +58,7 @@ Partial Friend Class TransfersLoanHq
         sql = sql & vbCrLf & ") and  (idconto = " & F_ContoInviiTraloco() & " or idcontocp = " & F_ContoInviiTraloco() & ")"
         ' A keyset cursor with optimistic locking allows AddNew and Update on the result.
         rrcd1.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockOptimistic)
+        Try
         With rrcd1
 
             If .EOF = True Then
@@ -143,6 +144,13 @@ Partial Friend Class TransfersLoanHq
             ' rrcd1 must be closed here, because SalvaRigaOneri reopens the same recordset.
             .Close()
         End With
+        Catch
+            If rrcd1.State <> ObjectStateEnum.adStateClosed Then
+                If rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+                rrcd1.Close()
+            End If
+            Throw
+        End Try
 
         ' The expense row is written only when bank charges were entered.
         If IsNothing.IsNt(Bankcharges.Text) = False Then
