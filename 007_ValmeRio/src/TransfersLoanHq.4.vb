@@ -42,7 +42,7 @@ Partial Friend Class TransfersLoanHq
 			' FormatNumber, which follows the current culture.
 			Bankcharges.Text = "0,00"
 		End If
-		If Not IsNt(NetTransferred.Text) Then
+		If IsNumeric(NetTransferred.Text) AndAlso IsNumeric(grossbirr.Text) AndAlso CDbl(NetTransferred.Text) <> 0 Then
 			' Gross divided by net, rounded to 6 decimals; for example gross 150000 and net 5000
 			' give 30.000000. With Option Strict Off both texts are converted to numbers at run
 			' time.
@@ -50,7 +50,7 @@ Partial Friend Class TransfersLoanHq
 			
 			ExchangeRate.Text = FormatNumber(xRate_C, 6)
 		Else
-			' With no net amount, the rate falls back to 1 so that ExchangeRate always shows a
+			' Without a numeric gross and a non-zero numeric net amount, the rate falls back to 1 so that ExchangeRate always shows a
 			' value.
 			xRate_C = 1
 			ExchangeRate.Text = FormatNumber(xRate_C, 6)
