@@ -112,6 +112,7 @@ Partial Friend Class TransfersLoanHq
             DataCombo3.Focus()
             Exit Sub
         End If
+        On Error GoTo ErrSalva
         Cursor = Cursors.AppStarting
         ' When Check3 is ticked the amounts are sign-inverted before they are written.
         If Check3.CheckState = System.Windows.Forms.CheckState.Checked Then
@@ -123,6 +124,7 @@ Partial Friend Class TransfersLoanHq
         Close_rrcd
         Salva_Trasf_HqToHq
         SalvaRiga()
+        On Error GoTo 0
         ' Clearing the transaction number and Id_Transferhq stops a following save in this window
         ' from reusing the record just written.
         Numerotransazione.Text = 0
@@ -238,8 +240,13 @@ Partial Friend Class TransfersLoanHq
         If IsLd("Irsocietari") Then
             Exit Sub
         End If
+        Exit Sub
 
-
+ErrSalva:
+        ' A failed save keeps the entry on screen, with the signs as they were typed.
+        Cursor = Cursors.Default
+        If Check3.CheckState = System.Windows.Forms.CheckState.Checked Then InvertiSegno()
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
     End Sub
 	
 	Private Sub Command4_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command4.Click
@@ -369,7 +376,7 @@ Partial Friend Class TransfersLoanHq
             Inserimento = False
             Visualizza()
         Else
-            C_SedeC = 0
+            If IsNothing.IsNt(C_SedeCompetenza) Then C_SedeC = 0
             C_progetto_Crendiconto_C = 0
             C_progetto_C = 0
             C_progetto_C = 0
@@ -555,6 +562,7 @@ Partial Friend Class TransfersLoanHq
 				IdDataBilancio.SelectionStart = 0
 				IdDataBilancio.SelectionLength = Len(IdDataBilancio.Text)
 				IdDataBilancio.Focus()
+				Exit Sub
 			ElseIf valida = True Then
 				IdDataBilancio.Text = Val_Data
 				If Not IsNothing.IsNt(IdDataBilancio.Text) Then
