@@ -12,8 +12,8 @@ Partial Friend Class TransfersLoanHq
 			grossbirr.Text = "0,00"
 			
 		End If
-		If IsNumeric(grossbirr.Text) = False Then
-			grossbirr.Text = "0,00"
+		If IsNumeric(NetTransferred.Text) = False Then
+			NetTransferred.Text = "0,00"
 			
 		End If
 		If IsNumeric(Bankcharges.Text) = False Then
@@ -24,7 +24,7 @@ Partial Friend Class TransfersLoanHq
         received.Text = FormatNumber(CDbl(grossbirr.Text) - CDbl(Bankcharges.Text), 2)
 		' The rate is gross divided by net, to 6 decimals. For example, 5500 / 100 gives
 		' 55.000000. With no net amount, the rate defaults to 1.
-		If IsNothing.IsNt(NetTransferred.Text) = False Then
+		If IsNothing.IsNt(NetTransferred.Text) = False AndAlso CDbl(NetTransferred.Text) <> 0 Then
             ExchangeRate.Text = FormatNumber(CDbl(grossbirr.Text) / CDbl(NetTransferred.Text), 6)
 		Else
             ExchangeRate.Text = FormatNumber(1, 6)
@@ -65,7 +65,7 @@ Partial Friend Class TransfersLoanHq
 	
     Private Sub Received_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles received.Leave
 		' An empty field becomes 0.00 on leaving.
-		If IsNothing.IsNt(received.Text) = False Then
+		If IsNumeric(received.Text) = True Then
 			received.Text = FormatNumber(received.Text, 2)
 		Else
 			received.Text = FormatNumber(0, 2)
@@ -277,7 +277,8 @@ Partial Friend Class TransfersLoanHq
 
     Private Sub Salva_Trasf_HqToHq()
 
-        On Error Resume Next
+        On Error GoTo ErrSalva
+        Dim Invertito As Boolean = False
         Dim RR As New ADODB.Recordset
 
         If IsNothing.IsNt(Id_Transferhq) = True Then
@@ -303,6 +304,7 @@ Partial Friend Class TransfersLoanHq
             ' opposite sign to what the form shows. For example, a displayed gross of 1000.00 is
             ' stored as -1000.00. The flip at the end restores the display.
             Call InvertiSegno()
+            Invertito = True
 
             .Fields("Iddate").Value = Iddate.Text
 
@@ -311,7 +313,7 @@ Partial Friend Class TransfersLoanHq
             .Fields("Transfercharges").Value = 0
             .Fields("NetTransferred").Value = NetTransferred.Text
             .Fields("grossbirr").Value = grossbirr.Text
-            .Fields("bankcharges").Value = Bankcharges.Text
+            If Not IsNothing.IsNt(Bankcharges.Text) Then .Fields("bankcharges").Value = Bankcharges.Text
             .Fields("Received").Value = received.Text
             .Fields("ExchangeRate").Value = Math.Round(CDbl(ExchangeRate.Text), 6)
             If IsNothing.IsNt(Numerotransazione.Text) = False Then
@@ -346,8 +348,21 @@ Partial Friend Class TransfersLoanHq
         ' This second flip undoes the one above, so the form shows the same values as before
         ' saving.
         Call InvertiSegno()
+        Invertito = False
         Call Close_rrcd()
+        Exit Sub
 
+ErrSalva:
+        Dim NumeroErr As Integer = Err.Number
+        Dim FonteErr As String = Err.Source
+        Dim DescrErr As String = Err.Description
+        On Error GoTo -1
+        On Error Resume Next
+        If Invertito = True Then Call InvertiSegno()
+        rrcd1.CancelUpdate()
+        Call Close_rrcd()
+        On Error GoTo 0
+        Err.Raise(NumeroErr, FonteErr, DescrErr)
 
     End Sub
 
