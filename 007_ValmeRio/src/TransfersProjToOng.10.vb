@@ -12,7 +12,7 @@ Partial Public Class TransfersProjToOng
         If Not IsNothing.IsNt(C_progetto_Crendiconto_C) And C_progetto_Crendiconto_C > 10000001 Then
             C_SedeCompetenza_C = Funzioni.Sede_progetto(C_progetto_Crendiconto_C)
         End If
-        On Error Resume Next
+        On Error GoTo Errore
 
         Id_Progetto = C_progetto_Crendiconto_C
 
@@ -113,6 +113,7 @@ Partial Public Class TransfersProjToOng
                 rrcd4!TassoCambio = 1 / F_TassoRendiconto(StringaValuta(rrcd4!IdValuta), rrcd4!DataReport, rrcd4!idprogettorendiconto)
 
 
+                On Error GoTo Errore
                 rrcd4.Update()
 
                 rrcd4.AddNew()
@@ -187,6 +188,7 @@ Partial Public Class TransfersProjToOng
                 rrcd4!IsoValuta = F_ValutaIso(F_ValutaReport(rrcd4!idprogettorendiconto))
                 rrcd4!TassoCambio = 1 / F_TassoRendiconto(StringaValuta(rrcd4!IdValuta), rrcd4!DataReport, rrcd4!idprogettorendiconto)
 
+                On Error GoTo Errore
                 rrcd4.Update()
                 rrcd4.Close()
 
@@ -202,6 +204,10 @@ Partial Public Class TransfersProjToOng
 ultima:
         Exit Sub
 Errore:
+        If rrcd4.State = ObjectStateEnum.adStateOpen Then
+            If rrcd4.EditMode <> EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
+            rrcd4.Close()
+        End If
         MsgBox(Err.Description)
         Resume ultima
 
