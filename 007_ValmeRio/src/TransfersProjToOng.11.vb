@@ -125,9 +125,9 @@ EventExitSub:
 		End If
 		
 		
-		' From here on, a field that fails to convert is skipped silently and the remaining fields
-		' are still saved.
-		On Error Resume Next
+		' From here on, a field that fails to convert or a failed Update cancels the pending edit,
+		' closes the recordset and passes the error on to the caller.
+		On Error GoTo ErrSalva
 		With rrcd1
 			
 			
@@ -138,7 +138,7 @@ EventExitSub:
             .Fields("Transfercharges").Value = 0
 			.Fields("NetTransferred").Value = CDbl(CambiatiInforEuro.Text) + 0
 			.Fields("grossbirr").Value = grossbirr.Text
-			.Fields("bankcharges").Value = Bankcharges.Text
+			If Bankcharges.Text <> "" Then .Fields("bankcharges").Value = Bankcharges.Text
 			.Fields("Received").Value = received.Text
 			.Fields("ExchangeRate").Value = System.Math.Round(CDbl(ExchangeRate_C.Text), 6)
 			' The transaction number is written only when filled, so editing with an empty box
@@ -151,8 +151,10 @@ EventExitSub:
 			.Fields("IDContoBanca").Value = C_ContoBanca_C
 			.Fields("IDContoSpese").Value = C_ContoSpese_C
 			.Fields("IDContoDC").Value = C_ContoDiffC
-			.Fields("DCambio").Value = DiffCambioCambiati.Text
-			.Fields("NumeroTransazioneDC").Value = Numerotransazione_D.Text
+			' Like bankcharges above, the difference and its entry number are written only when
+			' filled, so a transfer without a difference leaves these fields as they are.
+			If DiffCambioCambiati.Text <> "" Then .Fields("DCambio").Value = DiffCambioCambiati.Text
+			If Not IsNt(Numerotransazione_D.Text) Then .Fields("NumeroTransazioneDC").Value = Numerotransazione_D.Text
 			.Fields("Valuta").Value = C_ValutaSC
 			' The other-currency fields are fixed: rate 1 and zero amounts.
 			.Fields("ExchangeRateAltraValuta").Value = 1
@@ -184,6 +186,13 @@ EventExitSub:
 		' The second Update writes the composed id back to the same row.
 		rrcd1.Update()
 		Close_rrcd()
+		Exit Sub
+		
+ErrSalva: 
+		Dim exSalva As Exception = Err.GetException()
+		If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+		Close_rrcd()
+		Throw exSalva
 		
 	End Sub
     
