@@ -131,14 +131,14 @@ Partial Public Class TransfersProjToOng
 
         ' Non-numeric fields are reset to zero so the arithmetic below has numbers to work on.
         If Not IsNumeric(grossbirr.Text) Then grossbirr.Text = "0,00"
-        If Not IsNumeric(grossbirr.Text) Then grossbirr.Text = "0,00"
+        If Not IsNumeric(CambiatiInforEuro.Text) Then CambiatiInforEuro.Text = "0,00"
         If Not IsNumeric(Bankcharges.Text) Then Bankcharges.Text = "0,00"
 
         ' The subtraction converts both texts to numbers, so received is gross minus charges:
         ' 1.000,00 gross and 25,00 charges give 975,00.
         received.Text = FormatNumber(grossbirr.Text - Bankcharges.Text, 2)
 
-        If Not IsNothing.IsNt(CambiatiInforEuro.Text) Then
+        If Not IsNothing.IsNt(CambiatiInforEuro.Text) AndAlso CDbl(CambiatiInforEuro.Text) <> 0 Then
             ' The rate is gross divided by the converted amount: 1.000,00 over 20,00 gives
             ' 50,000000. With no converted amount the rate stays 1.
             ExchangeRate_C.Text = FormatNumber(grossbirr.Text / CambiatiInforEuro.Text, 6)
@@ -179,8 +179,9 @@ Partial Public Class TransfersProjToOng
 
     Private Sub Received_Leave(eventSender As Object, eventArgs As EventArgs) Handles received.Leave
 
-        ' Leaving the field empty stores 0,00, so the field always holds a formatted number.
-        If Not IsNothing.IsNt(received.Text) Then
+        ' Leaving the field empty or with text that is not a number stores 0,00, so the field
+        ' always holds a formatted number.
+        If Not IsNothing.IsNt(received.Text) AndAlso IsNumeric(received.Text) Then
             received.Text = FormatNumber(received.Text, 2)
         Else
 
