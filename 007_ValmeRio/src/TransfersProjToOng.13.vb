@@ -19,7 +19,7 @@ Partial Public Class TransfersProjToOng
         ' unconverted amount.
         If Not IsNumeric(ExchangeRate_C.Text) Then Exit Sub
         ' questo per le partite create dal RiconciliaClicca_Bloccato
-        received.Text = CDbl(grossbirr.Text) + 0 - (CDbl(Bankcharges.Text) + 0)
+        received.Text = CDbl(grossbirr.Text) + 0 - (If(IsNt(Bankcharges.Text), 0, CDbl(Bankcharges.Text)) + 0)
         ' The rate divides, so it is entered as units of the entered currency per reporting unit.
         ' Example: 9850 / 25 = 394.00.
         C_received = CDbl(received.Text) / CDbl(ExchangeRate_C.Text)
@@ -58,6 +58,7 @@ Partial Public Class TransfersProjToOng
             MsgBox(S_InfoRcdNr & nn)
             Numerotransazione_C.Text = nn
             ' This recordset is used only as a target for AddNew. No row read from it is used.
+            On Error GoTo errorhandler
             TblOutput = "select * from partitadoppia where idtransazione =0"
             rrcd4.Open(TblOutput, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
             ' First row: the project credit, booked on the withdrawal side.
@@ -286,7 +287,11 @@ Partial Public Class TransfersProjToOng
 
             rrcd4.Open(TblOutput, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
             ' If no row exists under this number, the first row is added instead of overwritten.
-            If rrcd4.EOF Then rrcd4.AddNew()
+            If rrcd4.EOF Then
+                rrcd4.AddNew()
+                rrcd4.Fields("numerotransazione").Value = Numerotransazione_C.Text
+                rrcd4.Fields("idsede").Value = C_SedeCompetenza_C
+            End If
 
             rrcd4.Fields("idprogetto").Value = 10000001
             rrcd4.Fields("dataTransazione").Value = Iddate.Text
