@@ -13,9 +13,9 @@ Partial Public Class TransfersProjToOng
         If C_progetto_Crendiconto_C = C_ProgettoRendiconto Then
             Exit Sub
         End If
-        ' From here on, a failing statement is skipped and execution goes on with the next one. A
-        ' row can therefore be saved with some fields left unset.
-        On Error Resume Next
+        ' From here on, a failing statement sends execution to the error handler, which shows the
+        ' message and closes the recordset.
+        On Error GoTo errore_
         ' The site lookup runs only for project ids above 10000000. For any other id,
         ' C_SedeCompetenza_C keeps whatever value it already held.
         If IsNt(C_progetto_Crendiconto_C) = False And C_progetto_Crendiconto_C > 10000000 Then
@@ -116,10 +116,10 @@ Partial Public Class TransfersProjToOng
         End If
 
         ' Continua cambi
-        On Error Resume Next
+        On Error GoTo errore_
         rrcd4.Fields("IdSedeAmm").Value = C_SedeAmm1
 
-        On Error Resume Next
+        On Error GoTo errore_
         rrcd4.Fields("DValuta").Value = 0
         rrcd4.Fields("AValuta").Value = 0
 
@@ -207,7 +207,7 @@ Partial Public Class TransfersProjToOng
 
         rrcd4.Fields("IdSedeAmm").Value = C_SedeAmm1
         ' Continua cambi
-        On Error Resume Next
+        On Error GoTo errore_
         rrcd4.Fields("DValuta").Value = 0
         rrcd4.Fields("AValuta").Value = 0
 
@@ -288,14 +288,14 @@ Partial Public Class TransfersProjToOng
         rrcd4.Fields("idprogettorendiconto").Value = C_ProgettoRendiconto
         Id_Progetto = C_ProgettoRendiconto
         rrcd4.Fields("IdSedeCompetenza").Value = C_SedeC
-        On Error Resume Next
+        On Error GoTo errore_
         ' C_SedeAmm is filled from the competence site only when it is empty, and it is shared by
         ' rows three and four.
         If IsNt(C_SedeAmm) Then
             C_SedeAmm = rrcd4.Fields("IdSedeCompetenza").Value ' Progetto rendiconto
         End If
         rrcd4.Fields("IdSedeAmm").Value = C_SedeAmm ' Progetto rendiconto
-        On Error Resume Next
+        On Error GoTo errore_
         rrcd4.Fields("DValuta").Value = 0
         rrcd4.Fields("AValuta").Value = 0
 
@@ -375,7 +375,7 @@ Partial Public Class TransfersProjToOng
             C_SedeAmm = rrcd4.Fields("IdSedeCompetenza").Value ' Progetto rendiconto
         End If
         rrcd4.Fields("IdSedeAmm").Value = C_SedeAmm ' Progetto rendiconto
-        On Error Resume Next
+        On Error GoTo errore_
         rrcd4.Fields("DValuta").Value = 0
         rrcd4.Fields("AValuta").Value = 0
 
@@ -403,6 +403,7 @@ Partial Public Class TransfersProjToOng
 ' The end label goes through Close_rrcd, so the recordset cleanup also runs when the path arrives
 ' from the error handler.
 Ed:
+        On Error Resume Next
         Call Close_rrcd()
         Exit Sub
 errore_:
