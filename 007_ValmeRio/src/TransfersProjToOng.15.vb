@@ -203,8 +203,8 @@ Partial Public Class TransfersProjToOng
         ' selezione del conto transfers o del conto banca dove sono contabilizzati gli oneri
         sql = sql & vbCrLf & " and  (idconto = " & F_ContoTransfers() & " or idconto = " & C_ContoBanca_C & ")"
 
-        ' From here on, any runtime error resumes at the statement after the failing one, so the
-        ' method always runs to its end.
+        ' From here on, any runtime error closes the open recordsets and is passed on to the
+        ' caller.
         On Error GoTo err_openRsTemp
 
         rrcd20.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
@@ -296,7 +296,13 @@ Partial Public Class TransfersProjToOng
         End With
         Exit Sub
 err_openRsTemp:
-        Resume Next
+        Dim errOneri As Exception = Err.GetException()
+        If rrcd20.State <> ObjectStateEnum.adStateClosed Then rrcd20.Close()
+        If rrcd1.State <> ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        Throw errOneri
     End Sub
     Private Sub SalvaRigaS()
         If IsNt(Numerotransazione_S.Text) Then Exit Sub
