@@ -9,7 +9,7 @@ Partial Public Class TransfersProjToOng
             rrcd1.Open(TblInput, cn, 0, 3)
             rrcd1.AddNew()
             With rrcd1
-                On Error Resume Next
+                On Error GoTo ErrScarica
                 .Fields("Iddate").Value = Iddate.Text
                 ' Gross and net are the same value and every charge field is 0, so the record
                 ' carries no charges.
@@ -53,7 +53,17 @@ Partial Public Class TransfersProjToOng
             cn.Execute("Update Transfershq set ID = " & Id_SedeGlobale * 10000000 & " + IdAutonumber  where id is null")
         End If
         salvataggio_pn = True
+        Exit Sub
 
+ErrScarica:
+        ' A failed field or Update drops the pending row and closes the shared recordset, so later
+        ' saves can open it again; the error goes on to the caller.
+        Dim exScarica As Exception = Err.GetException()
+        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        Throw exScarica
     End Sub
 
     Private Sub Calcola_LifoUIC()
