@@ -369,10 +369,10 @@ Partial Public Class TransfersProjToOng
 
         'Memorizza il progetto precedentemente inserito
         If Not IsNt(C_ProgettoRendiconto) Then
-            DiffCambioCambiati.ReadOnly = False
-            DiffCambioCambiati.BackColor = ColorTranslator.FromOle(&HFFFFFF)
-            CambiatiInforEuro.ReadOnly = False
-            CambiatiInforEuro.BackColor = ColorTranslator.FromOle(&HFFFFFF)
+            DiffCambioCambiati.ReadOnly = (Check1.CheckState <> System.Windows.Forms.CheckState.Checked)
+            DiffCambioCambiati.BackColor = ColorTranslator.FromOle(If(DiffCambioCambiati.ReadOnly, &HC0FFFF, &HFFFFFF))
+            CambiatiInforEuro.ReadOnly = (Check1.CheckState <> System.Windows.Forms.CheckState.Checked)
+            CambiatiInforEuro.BackColor = ColorTranslator.FromOle(If(CambiatiInforEuro.ReadOnly, &HC0FFFF, &HFFFFFF))
 
             ' An empty first office defaults to the global office.
             If IsNt(C_sede_1) Then C_sede_1 = Id_SedeGlobale
