@@ -21,7 +21,7 @@ Partial Public Class TransfersProjToOng
 		' Enter (13) and Tab (9) are consumed here so that focus moves to the currency box.
 		If KeyAscii = 13 Or KeyAscii = 9 Then
 			e.Handled = True
-			If IsNothing.IsNt(C_SedeAmm) Then
+			If Not IsNothing.IsNt(C_SedeAmm) Then
 				ComboSedeAmm.Text = CaricaValoriControlli.CaricaValore("elencosedi", "città", "idsede", C_SedeAmm)
 			End If
 			Visualizza()
@@ -62,7 +62,7 @@ Partial Public Class TransfersProjToOng
 		End If
 	End Sub
 	Private Sub Command1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command1.Click
-		On Error Resume Next
+		On Error GoTo ErrHand
 		If IsNothing.IsNt(F_ProgettiCreditiOng()) Then
 			MsgBox(S_WarnAccNgosCredits)
 			Exit Sub
@@ -138,12 +138,12 @@ Partial Public Class TransfersProjToOng
 		If ControllaDate(CDate(Iddate.Text), CDate(Iddate.Text), C_progetto_Crendiconto_C, Sede_Passaggio) = False Then MsgBox(S_WrongDate, MsgBoxStyle.Critical) : Iddate.Focus() : Exit Sub
 		
 		' A zero rate is rejected as well as a non-numeric one.
-		If Not IsNumeric(ExchangeRate.Text) Or ExchangeRate.Text = 0 Then
+		If Not IsNumeric(ExchangeRate.Text) OrElse ExchangeRate.Text = 0 Then
 			MsgBox(S_NonCompleto)
 			AmountInCurrency.Focus()
 			Exit Sub
 		End If
-		If Not IsNumeric(ExchangeRate_C.Text) Or ExchangeRate_C.Text = 0 Then
+		If Not IsNumeric(ExchangeRate_C.Text) OrElse ExchangeRate_C.Text = 0 Then
 			MsgBox(S_NonCompleto)
 			AmountInCurrency.Focus()
 			Exit Sub
