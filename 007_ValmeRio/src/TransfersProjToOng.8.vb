@@ -10,8 +10,8 @@ Partial Public Class TransfersProjToOng
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
         If KeyAscii = 13 Or KeyAscii = 9 Then
             eventArgs.Handled = True
-            ' Text that is not numeric is left untouched and focus still moves on.
-            If IsNumeric(DiffCambioCambiati.Text) Then
+            ' Empty text becomes zero; other text that is not numeric is left untouched and focus still moves on.
+            If IsNumeric(DiffCambioCambiati.Text) Or IsNothing.IsNt(DiffCambioCambiati.Text) Then
                 If IsNothing.IsNt(DiffCambioCambiati.Text) Then
                     DiffCambioCambiati.Text = FormatNumber(0, 2)
                 Else
