@@ -19,7 +19,8 @@ Partial Public Class TransfersProjToOng
         End If
 
         ' From here errors do not stop the routine. A failing statement is skipped and the next
-        ' one runs, so later steps still execute.
+        ' one runs, so later steps still execute; only a failed save of the first row is shown and
+        ' ends the routine before the bank row.
         On Error Resume Next
         Id_Progetto = C_ProgettoRendiconto
 
@@ -136,7 +137,14 @@ PROSEGUI:
 		rrcd4!TassoCambio = 1 / F_TassoRendiconto(StringaValuta(rrcd4!idvaluta), rrcd4!DataReport, rrcd4!idprogettorendiconto)
 
 
+		Err.Clear()
 		rrcd4.Update()
+		If Err.Number <> 0 Then
+			MsgBox(Err.Description, MsgBoxStyle.Critical)
+			rrcd4.CancelUpdate()
+			rrcd4.Close()
+			Exit Sub
+		End If
 
 		' The bank row mirrors the payable row, with the amounts on the withdrawal side.
 		rrcd4.AddNew()
