@@ -11,17 +11,18 @@ Partial Friend Class TransfersProjToOngCor
     ''' </summary>
     Private Sub Aggiorna_LggDiffCambi()
         Dim Numerotransazione_DP As Double
+        Dim InTrans As Boolean
 
-        ' Any failing statement is skipped and the next one runs, so a partial pair can still be
-        ' written.
-        On Error Resume Next
+        ' A failing statement, other than a currency field, or a failing Update shows its error
+        ' and ends the save before it is counted as done; a line already written is rolled back.
+        On Error GoTo ERR_Renamed
         ' The seat of competence is looked up only for report projects above 10000001. Both lines
         ' are booked on project 10000001 itself.
         If Not IsNt(C_progetto_Crendiconto_C) And C_progetto_Crendiconto_C > 10000001 Then
             C_SedeCompetenza_C = Sede_progetto(C_progetto_Crendiconto_C)
         End If
-        ' Non-numeric text leaves the stored lines untouched and writes nothing.
-        If Not IsNumeric(DiffCambioCambiati.Text) Then Exit Sub
+        ' Non-numeric text, other than an empty box, leaves the stored lines untouched and writes nothing.
+        If Not IsNumeric(DiffCambioCambiati.Text) And Not IsNt(DiffCambioCambiati.Text) Then Exit Sub
 
         ' An empty difference deletes the earlier pair for this number and seat instead of writing
         ' a new one.
@@ -37,6 +38,7 @@ while0:
             ' to the user.
             If IsNt(Numerotransazione_D.Text) Then
                 If Sede_Passaggio <> Id_SedeGlobale Then
+                    If IsNt(Val(Numerotransazione_C.Text)) Then Exit Sub
                     Numerotransazione_DP = CDbl(Numerotransazione_C.Text)
                     Numerotransazione_D.Text = Numerotransazione_DP
 
@@ -62,6 +64,8 @@ while0:
             ' Opened only so rows can be appended with AddNew. The keyset cursor with a
             ' pessimistic lock lets Update write them.
             TblOutput = "select * from partitadoppia where idtransazione =0"
+            cn.BeginTrans()
+            InTrans = True
             rrcd4.Open(TblOutput, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
 
@@ -130,6 +134,7 @@ while0:
             rrcd4.Fields("AvereRendiconto").Value = rrcd4.Fields("importoprelievi").Value * F_TassoRendiconto(StringaValuta(rrcd4.Fields("IdValuta").Value), rrcd4.Fields("DataReport").Value, rrcd4.Fields("idprogettorendiconto").Value)
             rrcd4.Fields("IsoValuta").Value = F_ValutaIso(F_ValutaReport(rrcd4.Fields("idprogettorendiconto").Value))
             rrcd4.Fields("TassoCambio").Value = 1 / F_TassoRendiconto(StringaValuta(rrcd4.Fields("IdValuta").Value), rrcd4.Fields("DataReport").Value, rrcd4.Fields("idprogettorendiconto").Value)
+            On Error GoTo ERR_Renamed
             rrcd4.Update()
 
             rrcd4.AddNew()
@@ -188,7 +193,10 @@ while0:
             rrcd4.Fields("AvereRendiconto").Value = rrcd4.Fields("importoprelievi").Value * F_TassoRendiconto(StringaValuta(rrcd4.Fields("IdValuta").Value), rrcd4.Fields("DataReport").Value, rrcd4.Fields("idprogettorendiconto").Value)
             rrcd4.Fields("IsoValuta").Value = F_ValutaIso(F_ValutaReport(rrcd4.Fields("idprogettorendiconto").Value))
             rrcd4.Fields("TassoCambio").Value = 1 / F_TassoRendiconto(StringaValuta(rrcd4.Fields("IdValuta").Value), rrcd4.Fields("DataReport").Value, rrcd4.Fields("idprogettorendiconto").Value)
+            On Error GoTo ERR_Renamed
             rrcd4.Update()
+            cn.CommitTrans()
+            InTrans = False
             ' Writes the number back, so the next save deletes and replaces this pair.
             Numerotransazione_D.Text = Numerotransazione_DP
 
@@ -197,7 +205,8 @@ while0:
 L1:
         Exit Sub
 ERR_Renamed: 
-
+        If rrcd4.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd4.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
+        If InTrans Then cn.RollbackTrans() : InTrans = False
         MsgBox(Err.Description)
         Resume L1
 
@@ -230,7 +239,7 @@ ERR_Renamed:
         If IsNt(DiffCambioCambiati.Text) Then DiffCambioCambiati.Text = FormatNumber(0, 2)
 
         ' The gross amount defaults to AmountInCurrency, formatted to two decimals.
-        If IsNt(grossbirr.Text) Then grossbirr.Text = FormatNumber(AmountInCurrency.Text, 2)
+        If IsNt(grossbirr.Text) Then grossbirr.Text = FormatNumber(IIf(IsNumeric(AmountInCurrency.Text), AmountInCurrency.Text, 0), 2)
 
         ' For currency 1001 the exchanged euro amount always mirrors the net transferred amount.
         If C_ValutaC = 1001 Then CambiatiInforEuro.Text = NetTransferred.Text
