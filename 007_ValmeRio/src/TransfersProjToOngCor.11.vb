@@ -306,7 +306,7 @@ Partial Friend Class TransfersProjToOngCor
         If LCase(Nome_Azienda) Like "emergency" = False Then
             TblInput = TblInput & " (conti.idmastro = 4 "
         Else
-            TblInput = TblInput & " gruppicoge.budgetitem like '050.030%'"
+            TblInput = TblInput & " (gruppicoge.budgetitem like '050.030%'"
 
         End If
 
@@ -360,7 +360,7 @@ Partial Friend Class TransfersProjToOngCor
         If LCase(Nome_Azienda) Like "emergency" = False Then
             TblInput = TblInput & " (conti.idmastro = 4"
         Else
-            TblInput = TblInput & " gruppicoge.budgetitem like '050.030%'"
+            TblInput = TblInput & " (gruppicoge.budgetitem like '050.030%'"
         End If
         TblInput = TblInput & " and conti.idprogetto = 10000001"  ' progetto fittizio
         TblInput = TblInput & " and not conti.contoreport like '%.0'"
@@ -378,7 +378,7 @@ Partial Friend Class TransfersProjToOngCor
 
         CaricaCB(DcSpese, TblInput, "NomeConto", "idconto")
         On Error Resume Next
-        If Not IsNt(C_ContoSpese_C) Then DcSpese.Text = CaricaValore("conti", "nomeconto", "idconto", C_ContoSpese_C)
+        If Not IsNt(C_ContoSpese_C) Then DcSpese.Text = CaricaValore("conti", "nomeconto + ' ' + ContoReport", "idconto", C_ContoSpese_C)
 
 
     End Sub
