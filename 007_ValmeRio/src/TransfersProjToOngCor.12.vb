@@ -289,7 +289,7 @@ Partial Friend Class TransfersProjToOngCor
         ' example, 1000,00 gross with 25,00 charges gives 975,00.
         received.Text = FormatNumber(CDbl(grossbirr.Text) - CDbl(Bankcharges.Text), 2)
 
-        If Not IsNt(CambiatiInforEuro.Text) Then
+        If IsNumeric(CambiatiInforEuro.Text) AndAlso CDbl(CambiatiInforEuro.Text) <> 0 Then
 
             ' The rate is the gross amount divided by the converted euro amount, shown to six
             ' decimals. For example, 5500 / 100 gives 55,000000. It uses the gross amount, not the
@@ -297,7 +297,7 @@ Partial Friend Class TransfersProjToOngCor
             ExchangeRate_C.Text = FormatNumber(CDbl(grossbirr.Text) / CDbl(CambiatiInforEuro.Text), 6)
 
         Else
-            ' With no converted euro amount entered, the rate defaults to 1.
+            ' With no usable converted euro amount entered, the rate defaults to 1.
             ExchangeRate_C.Text = FormatNumber(1, 6)
 
         End If
@@ -344,8 +344,8 @@ Partial Friend Class TransfersProjToOngCor
 
     Private Sub Received_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles received.Leave
 
-        ' On leaving, the amount is always shown with two decimals. An empty box becomes 0.
-        If Not IsNt(received.Text) Then
+        ' On leaving, the amount is always shown with two decimals. An empty or non-numeric box becomes 0.
+        If IsNumeric(received.Text) Then
             received.Text = FormatNumber(received.Text, 2)
         Else
             received.Text = FormatNumber(0, 2)
