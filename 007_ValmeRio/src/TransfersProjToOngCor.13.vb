@@ -22,7 +22,7 @@ Partial Friend Class TransfersProjToOngCor
         If Not IsNumeric(ExchangeRate_C.Text) Then Exit Sub
         ' The "+ 0" turns the text boxes into numbers before subtracting. Example: gross 10000,
         ' charges 150 gives received 9850, and at rate 50 C_received is 197.00.
-        received.Text = grossbirr.Text + 0 - (Bankcharges.Text + 0)
+        received.Text = grossbirr.Text + 0 - (If(IsNothing.IsNt(Bankcharges.Text), "0", Bankcharges.Text) + 0)
         C_received = received.Text / ExchangeRate_C.Text
         C_received = Math.Round(C_received, 2)
 
@@ -153,7 +153,9 @@ L0:
 
         rrcd4.Fields("TassoCambio").Value = 1 / F_TassoRendiconto(StringaValuta(rrcd4.Fields("IdValuta").Value), rrcd4.Fields("DataReport").Value, rrcd4.Fields("idprogettorendiconto").Value)
 
+        Err.Clear()
         rrcd4.Update()
+        If Err.Number <> 0 Then MsgBox(Err.Description) : rrcd4.CancelUpdate() : GoTo L1
 
         ' The second row is the bank deposit of the received amount. It uses the same transaction
         ' number and seat as the first row.
@@ -222,7 +224,9 @@ L0:
         rrcd4.Fields("AvereRendiconto").Value = (rrcd4.Fields("importoprelievi").Value) * F_TassoRendiconto(StringaValuta(rrcd4.Fields("IdValuta").Value), rrcd4.Fields("DataReport").Value, rrcd4.Fields("idprogettorendiconto").Value)
         rrcd4.Fields("IsoValuta").Value = F_ValutaIso(F_ValutaReport(rrcd4.Fields("idprogettorendiconto").Value))
         rrcd4.Fields("TassoCambio").Value = 1 / F_TassoRendiconto(StringaValuta(rrcd4.Fields("IdValuta").Value), rrcd4.Fields("DataReport").Value, rrcd4.Fields("idprogettorendiconto").Value)
+        Err.Clear()
         rrcd4.Update()
+        If Err.Number <> 0 Then MsgBox(Err.Description) : rrcd4.CancelUpdate() : GoTo L1
 
         ' The charges row is written only when Bankcharges holds a non-empty number. Otherwise the
         ' code jumps straight to closing the recordset.
@@ -296,7 +300,9 @@ L0:
         rrcd4.Fields("AvereRendiconto").Value = (rrcd4.Fields("importoprelievi").Value) * F_TassoRendiconto(StringaValuta(rrcd4.Fields("IdValuta").Value), rrcd4.Fields("DataReport").Value, rrcd4.Fields("idprogettorendiconto").Value)
         rrcd4.Fields("IsoValuta").Value = F_ValutaIso(F_ValutaReport(rrcd4.Fields("idprogettorendiconto").Value))
         rrcd4.Fields("TassoCambio").Value = 1 / F_TassoRendiconto(StringaValuta(rrcd4.Fields("IdValuta").Value), rrcd4.Fields("DataReport").Value, rrcd4.Fields("idprogettorendiconto").Value)
+        Err.Clear()
         rrcd4.Update()
+        If Err.Number <> 0 Then MsgBox(Err.Description) : rrcd4.CancelUpdate() : GoTo L1
 L1:
         Close_rrcd()
         Exit Sub
