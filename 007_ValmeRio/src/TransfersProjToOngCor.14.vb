@@ -13,9 +13,9 @@ Partial Class TransfersProjToOngCor
     Private Sub Aggiorna_Lgg_Sede()
         ' No entries are written when both sides share the same reporting project.
         If C_progetto_Crendiconto_C = C_ProgettoRendiconto Then Exit Sub
-        ' From here on, a failing statement is skipped and the next one runs, so a failed lookup
-        ' or field write leaves that value unset or stale while the row is still saved.
-        On Error Resume Next
+        ' From here on, a failing statement jumps to Err_Sede, which reports the error and closes
+        ' the recordset.
+        On Error GoTo Err_Sede
         ' The office is looked up only for ids above 10000001. Otherwise C_SedeCompetenza_C keeps
         ' whatever value it already had.
         If IsNt(C_progetto_Crendiconto_C) = False And C_progetto_Crendiconto_C > 10000001 Then
@@ -95,9 +95,9 @@ Partial Class TransfersProjToOngCor
         ' When no administrative office is set, the competence office is used. The fallback is
         ' kept in C_SedeAmm1, so later rows on this side reuse it.
         If IsNt(C_SedeAmm1) = True Then C_SedeAmm1 = rrcd4!IdSedeCompetenza
-        On Error Resume Next
+        On Error GoTo Err_Sede
         rrcd4!IdSedeAmm = C_SedeAmm1
-        On Error Resume Next
+        On Error GoTo Err_Sede
 
         rrcd4!DValuta = 0
         rrcd4!AValuta = 0
@@ -169,7 +169,7 @@ Partial Class TransfersProjToOngCor
         rrcd4!IdSedeCompetenza = C_SedeCompetenza_C
         If IsNt(C_SedeAmm1) = True Then C_SedeAmm1 = rrcd4!IdSedeCompetenza
         rrcd4!IdSedeAmm = C_SedeAmm1
-        On Error Resume Next
+        On Error GoTo Err_Sede
 
 
         rrcd4!DValuta = 0
@@ -238,10 +238,10 @@ Partial Class TransfersProjToOngCor
         rrcd4!idprogettorendiconto = C_ProgettoRendiconto
         Id_Progetto = C_ProgettoRendiconto
         rrcd4!IdSedeCompetenza = C_SedeC
-        On Error Resume Next
+        On Error GoTo Err_Sede
         If IsNt(C_SedeAmm) = True Then C_SedeAmm = rrcd4!IdSedeCompetenza
         rrcd4!IdSedeAmm = C_SedeAmm
-        On Error Resume Next
+        On Error GoTo Err_Sede
 
 
         rrcd4!DValuta = 0
@@ -308,7 +308,7 @@ Partial Class TransfersProjToOngCor
         rrcd4!IdSedeCompetenza = C_SedeC
         If IsNt(C_SedeAmm) = True Then C_SedeAmm = rrcd4!IdSedeCompetenza
         rrcd4!IdSedeAmm = C_SedeAmm
-        On Error Resume Next
+        On Error GoTo Err_Sede
 
 
         rrcd4!DValuta = 0
@@ -330,6 +330,8 @@ Partial Class TransfersProjToOngCor
 Finestra:
         Close_rrcd()
         Exit Sub
+Err_Sede:
+        If rrcd4.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd4.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
         MsgBox(Err.Description)
         Resume Finestra
     End Sub
