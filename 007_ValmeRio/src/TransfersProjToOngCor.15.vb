@@ -245,7 +245,12 @@ Partial Friend Class TransfersProjToOngCor
         End With
         Exit Sub
 ErrorHandler:
-        Resume Next
+        Dim Errore As Exception = Err.GetException()
+        On Error Resume Next
+        If rrcd20.State <> ObjectStateEnum.adStateClosed Then rrcd20.Close()
+        If rrcd1.State <> ObjectStateEnum.adStateClosed Then rrcd1.CancelUpdate() : rrcd1.Close()
+        On Error GoTo 0
+        Throw Errore
     End Sub
     ''' <summary>
     ''' Writes the outgoing transfer row for transaction Numerotransazione_S, withdrawing from the
