@@ -161,7 +161,7 @@ Partial Friend Class TransfersProjToOngCor
                 ' difference.
                 CambiatiInforEuro.Text = rs.Fields("eurodepositi").Value - rs.Fields("europrelievi").Value
             End If
-            DcBanca2.Text = CaricaValoriControlli.CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_contobanca)
+            DcBanca2.Text = CaricaValoriControlli.CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_ContoBanca_C)
             rs.Close()
             ''' Legge Riga Spese Variacambio C
             sql = "Select * from partitadoppia  where numerotransazione=" & Numerotransazione_C.Text & " and idsede = " & Sede_Passaggio
@@ -183,10 +183,10 @@ Partial Friend Class TransfersProjToOngCor
             End If
             rs.Close()
             ' Carica Sede Amm
-            If Not IsNothing.IsNt(C_SedeAmm) Then
+            If Not IsNothing.IsNt(C_SedeAmm1) Then
                 ComboSedeAmm1.Text = CaricaValoriControlli.CaricaValore("elencosedi", "città", "idsede", C_SedeAmm1)
             End If
-            If Not IsNothing.IsNt(C_SedeAmm) Then
+            If Not IsNothing.IsNt(C_SedeCompetenza_C) Then
                 ComboSede1.Text = CaricaValoriControlli.CaricaValore("elencosedi", "città", "idsede", C_SedeCompetenza_C)
             End If
             '  Carica Valuta C
@@ -246,7 +246,7 @@ Partial Friend Class TransfersProjToOngCor
             ' Keeps the amount as it was loaded.
             importoSalvato = AmountInCurrency.Text
             Dim cambio As Double
-            If Not IsNothing.IsNt(AmountInCurrency.Text) And Not IsNothing.IsNt(NetTransferred.Text) Then
+            If Not IsNothing.IsNt(AmountInCurrency.Text) And Not IsNothing.IsNt(NetTransferred.Text) AndAlso CDbl(NetTransferred.Text) <> 0 Then
                 ' The rate is local amount per euro, rounded to 6 decimals. Example: 5000 / 100 =
                 ' 50.000000.
                 cambio = AmountInCurrency.Text() / NetTransferred.Text()
