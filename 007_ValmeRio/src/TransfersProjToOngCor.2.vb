@@ -129,9 +129,15 @@ Partial Class TransfersProjToOngCor
         ' Leaves out the transaction numbers of the transfer being edited, so its own lines do not
         ' decide which currencies are offered.
         sql = sql & vbCrLf & " and not ("
-        sql = sql & vbCrLf & " numerotransazione = " & NumeroSql(Numerotransazione_C.Text)
-        sql = sql & vbCrLf & " or"
-        sql = sql & vbCrLf & " numerotransazione = " & NumeroSql(Numerotransazione_S.Text)
+        sql = sql & vbCrLf & " 1 = 0"
+        If Not IsNt(Numerotransazione_C.Text) Then
+            sql = sql & vbCrLf & " or"
+            sql = sql & vbCrLf & " numerotransazione = " & NumeroSql(Numerotransazione_C.Text)
+        End If
+        If Not IsNt(Numerotransazione_S.Text) Then
+            sql = sql & vbCrLf & " or"
+            sql = sql & vbCrLf & " numerotransazione = " & NumeroSql(Numerotransazione_S.Text)
+        End If
         If Not IsNt(Numerotransazione_D.Text) Then
             sql = sql & vbCrLf & " or"
             sql = sql & vbCrLf & " numerotransazione = " & NumeroSql(Numerotransazione_D.Text)
@@ -214,7 +220,11 @@ ErrGestione:
 
     Private Sub Salvataggio()
         sql = "Select * from Transfershq  "
-        sql = sql & vbCrLf & " where (numerotransazione=" & NumeroSql(Numerotransazione_S.Text) & " )  "
+        If Numerotransazione_S.Text = "" Then
+            sql = sql & vbCrLf & " where (1 = 0)  "
+        Else
+            sql = sql & vbCrLf & " where (numerotransazione=" & NumeroSql(Numerotransazione_S.Text) & " )  "
+        End If
         sql = sql & vbCrLf & " and idsede1 = " & Sede_Passaggio
         rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         ' A transfer is matched by transaction number and office; with no match a new row is
@@ -268,7 +278,20 @@ ErrGestione:
 
         End With
 
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            rrcd1.CancelUpdate()
+            Close_rrcd()
+            salvataggio_pn = False
+            Exit Sub
+        End If
         Cn_rcd1Update(rrcd1)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Close_rrcd()
+            salvataggio_pn = False
+            Exit Sub
+        End If
         Close_rrcd()
         ' Runs after the row is written so the new row already has its IdAutonumber. Each office
         ' gets its own ID range, e.g. Sede_Passaggio 3 and IdAutonumber 42 give ID 30000042;
