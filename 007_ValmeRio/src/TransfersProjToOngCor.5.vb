@@ -315,7 +315,7 @@ Partial Friend Class TransfersProjToOngCor
                 d = AmountInCurrency.Text / NetTransferred.Text
                 ExchangeRate.Text = FormatNumber(Math.Round(d, 6), 6)
             Else
-                ExchangeRate_C.Text = FormatNumber(0, 6)
+                ExchangeRate.Text = FormatNumber(0, 6)
             End If
             ' Only the unchecked state recomputes DiffCambioCambiati; checked leaves its previous
             ' text.
