@@ -84,7 +84,7 @@ Partial Friend Class TransfersProjToOngCor
 		
 		' Snapshot of the amount when the field is entered. The KeyPress handler compares against
 		' it and reruns Calcola_Lifo only when the amount has actually changed.
-		importoSalvato = CDbl(AmountInCurrency.Text)
+		If IsNumeric(AmountInCurrency.Text) Then importoSalvato = CDbl(AmountInCurrency.Text) Else importoSalvato = 0
 		
 		With AmountInCurrency
 			.Select(0, Len(.Text))
@@ -177,7 +177,7 @@ Partial Friend Class TransfersProjToOngCor
 					
 					' The snapshot is refreshed here, so a later edit of AmountInCurrency is
 					' compared against the amount confirmed together with this net figure.
-					importoSalvato = CDbl(AmountInCurrency.Text)
+					If IsNumeric(AmountInCurrency.Text) Then importoSalvato = CDbl(AmountInCurrency.Text) Else importoSalvato = 0
 					
 					
 					If isnothing.Isnt(AmountInCurrency.Text) = False And isnothing.Isnt(NetTransferred.Text) = False Then
