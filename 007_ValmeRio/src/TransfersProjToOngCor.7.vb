@@ -18,7 +18,7 @@ Partial Class TransfersProjToOngCor
         Else
             If IsNt(C_SedeC) Then
                 C_SedeC = Sede_Passaggio
-                If IsNt(C_SedeC) Then C_SedeAmm = C_SedeC
+                If IsNt(C_SedeAmm) And Not IsNt(C_SedeC) Then C_SedeAmm = C_SedeC
             End If
             ComboSede.Text = CaricaValoriControlli.CaricaValore("elencosedi", "città", "idsede", C_SedeC)
             ComboSedeAmm.Text = CaricaValoriControlli.CaricaValore("elencosedi", "città", "idsede", C_SedeAmm)
@@ -91,7 +91,7 @@ Partial Class TransfersProjToOngCor
 
     Private Sub ComboSedeAmm_KeyPress(ByVal eventSender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ComboSedeAmm.KeyPress
         If Asc(e.KeyChar) = 13 Or Asc(e.KeyChar) = 9 Then
-            If IsNt(C_SedeAmm) Then ComboSedeAmm.Text = CaricaValoriControlli.CaricaValore("elencosedi", "città", "idsede", C_SedeAmm)
+            If Not IsNt(C_SedeAmm) Then ComboSedeAmm.Text = CaricaValoriControlli.CaricaValore("elencosedi", "città", "idsede", C_SedeAmm)
             Visualizza()
             DataCombo1.Focus()
         End If
@@ -135,10 +135,10 @@ Partial Class TransfersProjToOngCor
     End Sub
 
 	Private Sub Command1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command1.Click
-        ' With On Error Resume Next, a failing statement is skipped and the rest of the save still
-        ' runs. The form closes at Errore only when execution falls through after
+        ' A failing statement stops the save, shows its message and then closes the form at
+        ' Errore. The form also closes at Errore when execution falls through after
         ' E_UpdateDataFattura. A check that exits early leaves the form open.
-        On Error Resume Next
+        On Error GoTo ErroreMsg
 
         If IsNt(Description.Text) Then
             Description.Focus()
@@ -406,6 +406,7 @@ Errore:
         Azzera()
 
         Exit Sub
+ErroreMsg:
         MsgBox(Err.Description)
         Resume Errore
 
