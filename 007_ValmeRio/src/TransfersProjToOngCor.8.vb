@@ -92,7 +92,7 @@ Partial Friend Class TransfersProjToOngCor
                         NetTransferred.Text = CambiatiInforEuro.Text
                     End If
 
-                    If Not IsNothing.IsNt(NetTransferred.Text) Then
+                    If Not IsNothing.IsNt(NetTransferred.Text) AndAlso Not IsNothing.IsNt(CambiatiInforEuro.Text) Then
                         ' The difference is net transferred minus amount exchanged, to two places:
                         ' 1010 - 1000 gives 10.00. Because an empty net amount is first filled
                         ' with the exchanged amount, the difference then comes out as 0.00.
