@@ -11,9 +11,10 @@ Partial Friend Class TransfersProjToOngCor
         Dim Rs As New ADODB.Recordset
         Dim N As Double
         Dim i As Double
-        ' With Resume Next in force, a failing statement is skipped and the routine carries on
-        ' with the next one. A failed field assignment therefore leaves that field as it was.
-        On Error Resume Next
+        Dim InTrans As Boolean
+        ' An error sends the routine to L_5, which shows it and abandons the save. Where Resume
+        ' Next is set below, a failed field assignment leaves that field as it was.
+        On Error GoTo L_5
 
 
             C_bank = 0
@@ -84,6 +85,8 @@ Partial Friend Class TransfersProjToOngCor
             ' The filter only serves to open the table with a keyset, pessimistic cursor so AddNew
             ' can append the two rows.
             TblOutput = "select * from partitadoppia where idtransazione =0"
+            cn.BeginTrans()
+            InTrans = True
             rrcd4.Open(TblOutput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
             rrcd4.AddNew()
@@ -194,6 +197,7 @@ Partial Friend Class TransfersProjToOngCor
             rrcd4("TassoCambio").Value = 1 / F_TassoRendiconto(StringaValuta(rrcd4("IdValuta").Value), rrcd4("DataReport").Value, rrcd4("idprogettorendiconto").Value)
 
 
+            On Error GoTo L_5
             rrcd4.Update()
 
             ' The second row reuses the open recordset and the same N, with the bank account
@@ -282,7 +286,10 @@ Partial Friend Class TransfersProjToOngCor
             rrcd4("TassoCambio").Value = 1 / F_TassoRendiconto(StringaValuta(rrcd4("IdValuta").Value), rrcd4("DataReport").Value, rrcd4("idprogettorendiconto").Value)
 
 
+            On Error GoTo L_5
             rrcd4.Update()
+            cn.CommitTrans()
+            InTrans = False
 
             ' The number is written back to the field, so a later call reuses it instead of
             ' drawing a new one unless the field is cleared.
@@ -509,7 +516,9 @@ L_4:
         On Error Resume Next
 
         ' Closing runs under Resume Next, so an error here is not shown.
+        rrcd4.CancelUpdate()
         rrcd4.Close()
+        If InTrans Then cn.RollbackTrans()
 
         Exit Sub
 L_5:
