@@ -19,11 +19,11 @@ Partial Class TransfersHQCompensazioni
         'TRANSAZIONE TRANSITORIO
 
 
-        On Error Resume Next
+        On Error GoTo Errore
         rrcd0.Open("SELECT  idconto, IDConto1 From TabellaContiUtiliTransfersHq where id = 1 ", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
-        ' If row id 1 is missing, this read fails under On Error Resume Next and ContoBanca stays
-        ' 0.
+        ' If row id 1 is missing, this read fails and the error is reported before any line is
+        ' posted.
         ContoBanca = rrcd0.Fields("idconto").Value
         rrcd0.Close()
 
@@ -123,9 +123,9 @@ Partial Class TransfersHQCompensazioni
         ' C_SedeAmm1 is filled only when empty. The first line sets it and the bank line reuses
         ' it, so both lines of this side share one administrative branch.
         If IsNt(C_SedeAmm1) Then C_SedeAmm1 = rrcd4.Fields("IdSedeCompetenza").Value
-        On Error Resume Next
+        On Error GoTo Errore
         rrcd4.Fields("IdSedeAmm").Value = C_SedeAmm1
-        On Error Resume Next
+        On Error GoTo Errore
         rrcd4.Fields("DValuta").Value = 0
         rrcd4.Fields("AValuta").Value = 0
         ' For currency 1001 the currency columns are overwritten with the euro columns. This
@@ -206,7 +206,7 @@ Partial Class TransfersHQCompensazioni
         End If
         If IsNt(C_SedeAmm1) Then C_SedeAmm1 = rrcd4.Fields("IdSedeCompetenza").Value
         rrcd4.Fields("IdSedeAmm").Value = C_SedeAmm1
-        On Error Resume Next
+        On Error GoTo Errore
         rrcd4.Fields("DValuta").Value = 0
         rrcd4.Fields("AValuta").Value = 0
         If rrcd4.Fields("IdValuta").Value = 1001 Then
@@ -286,12 +286,12 @@ Partial Class TransfersHQCompensazioni
         Else
             rrcd4.Fields("IdSedeCompetenza").Value = C_SedeC
         End If
-        On Error Resume Next
+        On Error GoTo Errore
         ' C_SedeAmm works like C_SedeAmm1 but is separate, so the second side can get a different
         ' administrative branch.
         If IsNt(C_SedeAmm) Then C_SedeAmm = rrcd4.Fields("IdSedeCompetenza").Value
         rrcd4.Fields("IdSedeAmm").Value = C_SedeAmm
-        On Error Resume Next
+        On Error GoTo Errore
         rrcd4.Fields("DValuta").Value = 0
         rrcd4.Fields("AValuta").Value = 0
         If rrcd4.Fields("IdValuta").Value = 1001 Then
@@ -365,7 +365,7 @@ Partial Class TransfersHQCompensazioni
         End If
         If IsNt(C_SedeAmm) Then C_SedeAmm = rrcd4.Fields("IdSedeCompetenza").Value
         rrcd4.Fields("IdSedeAmm").Value = C_SedeAmm
-        On Error Resume Next
+        On Error GoTo Errore
         rrcd4.Fields("DValuta").Value = 0
         rrcd4.Fields("AValuta").Value = 0
         If rrcd4.Fields("IdValuta").Value = 1001 Then
@@ -397,9 +397,15 @@ Chiudi:
         Exit Sub
 
 Errore:
-
-        MsgBox(Err.Description)
-        Resume Chiudi
+        ' The pending line is dropped so that Close_rrcd can close rrcd4, and the error goes back
+        ' to Command1_Click, which shows it and skips the link record.
+        Dim nErrStorni As Integer = Err.Number
+        Dim sErrStorni As String = Err.Description
+        If rrcd4.State = ADODB.ObjectStateEnum.adStateOpen Then
+            If rrcd4.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
+        End If
+        Close_rrcd()
+        Err.Raise(nErrStorni, , sErrStorni)
 
     End Sub
 
