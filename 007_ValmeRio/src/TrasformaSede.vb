@@ -12,7 +12,7 @@ Module TrasformaSede
         ' done.
         If C_Sede = C_sede_old Then Exit Sub
 
-        ' From here on a runtime error skips to the next statement. The Alter Table fails once
+        ' Until the remapping below, a runtime error skips to the next statement. The Alter Table fails once
         ' DataDefPSlip exists and execution continues, so the column is there before it is read
         ' below.
         On Error Resume Next
@@ -50,6 +50,11 @@ Module TrasformaSede
             End With
         End If
 
+        ' From here a failing update undoes the whole remapping and goes to the caller. EseguiSqlComm
+        ' would log it and go on, so the updates run on cn.
+        On Error GoTo ErroreTrasferimento
+        cn.BeginTrans()
+
         ' Ledger entries keyed by competence office move to the new office. The same pattern
         ' repeats for each table that stores an office id.
         sql = " Update "
@@ -57,14 +62,14 @@ Module TrasformaSede
         sql = sql & vbCrLf & " set "
         sql = sql & vbCrLf & " idsedecompetenza = " & C_Sede
         sql = sql & vbCrLf & " where idsedecompetenza = " & C_sede_old
-        EseguiSqlComm(sql)
+        cn.Execute(sql)
 
         sql = " Update "
         sql = sql & vbCrLf & " ProgettiDettaglioAttività "
         sql = sql & vbCrLf & " set "
         sql = sql & vbCrLf & " idsedecompetenza = " & C_Sede
         sql = sql & vbCrLf & " where idsedecompetenza = " & C_sede_old
-        EseguiSqlComm(sql)
+        cn.Execute(sql)
 
         sql = " Update "
         sql = sql & vbCrLf & " Transfershq "
@@ -72,49 +77,57 @@ Module TrasformaSede
         sql = sql & vbCrLf & " idsede = " & C_Sede
         sql = sql & vbCrLf & " where "
         sql = sql & vbCrLf & " idsede = " & C_sede_old
-        EseguiSqlComm(sql)
+        cn.Execute(sql)
 
         sql = " Update "
         sql = sql & vbCrLf & " progetti "
         sql = sql & vbCrLf & " set "
         sql = sql & vbCrLf & " idsede = " & C_Sede
         sql = sql & vbCrLf & " where idsede = " & C_sede_old
-        EseguiSqlComm(sql)
+        cn.Execute(sql)
 
         sql = "update partitadoppia "
         sql = sql & vbCrLf & " set idsedecompetenza = " & C_Sede
         sql = sql & vbCrLf & " where idsedecompetenza= " & C_sede_old
-        EseguiSqlComm(sql)
+        cn.Execute(sql)
 
         sql = " Update "
         sql = sql & vbCrLf & " Transfershq "
         sql = sql & vbCrLf & " set "
         sql = sql & vbCrLf & " idsede = " & C_Sede
         sql = sql & vbCrLf & " where Idsede = " & C_sede_old
-        EseguiSqlComm(sql)
+        cn.Execute(sql)
 
         sql = " Update "
         sql = sql & vbCrLf & " bustetesta "
         sql = sql & vbCrLf & " set "
         sql = sql & vbCrLf & " idsede = " & C_Sede
         sql = sql & vbCrLf & " where idsede = " & C_sede_old
-        EseguiSqlComm(sql)
+        cn.Execute(sql)
 
         sql = " Update "
         sql = sql & vbCrLf & " bustetestapagamento "
         sql = sql & vbCrLf & " set "
         sql = sql & vbCrLf & " idsede = " & C_Sede
         sql = sql & vbCrLf & " where idsede= " & C_sede_old
-        EseguiSqlComm(sql)
+        cn.Execute(sql)
 
         sql = " Update "
         sql = sql & vbCrLf & " percipientitesta "
         sql = sql & vbCrLf & " set "
         sql = sql & vbCrLf & " idsede = " & C_Sede
         sql = sql & vbCrLf & " where idsede = " & C_sede_old
-        EseguiSqlComm(sql)
+        cn.Execute(sql)
 
+        cn.CommitTrans()
         Close_rrcd()
+        Exit Sub
+
+ErroreTrasferimento:
+        Dim ErroreRimappa As Exception = Err.GetException()
+        cn.RollbackTrans()
+        Close_rrcd()
+        Throw ErroreRimappa
 
     End Sub
 
