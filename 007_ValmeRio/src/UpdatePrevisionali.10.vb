@@ -125,6 +125,7 @@ lbl0:
         End If
         On Error GoTo lblerr
         rs1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+        If rs1.State <> ADODB.ObjectStateEnum.adStateOpen Then Exit Sub
         PP1 = 0
         Dim C_ProgettoRiferimento As Double
         C_ProgettoRiferimento = C_Progetto
@@ -267,6 +268,7 @@ lblerr:
         End Select
         On Error GoTo lblerr
         rrcd10.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+        If rrcd10.State <> ADODB.ObjectStateEnum.adStateOpen Then Exit Sub
         If Not rrcd10.EOF Then
             rrcd10.MoveLast()
             ' Each project adds an equal share of 10000 to the outer bar.
