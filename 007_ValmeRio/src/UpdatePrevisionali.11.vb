@@ -9,6 +9,7 @@ Partial Module UpdatePrevisionali
     Public Sub ApplicaUnPianFin(Anno As Integer)
         On Error GoTo Errore_Da_Gestire
         Dim Giro As Double
+        Dim Fallito As Boolean
         Dim isovaluta As String, IsoValutaReport As String
         sql = "SELECT PP.IdProgettorendiconto, p.idvalutareport, DataTransazione, IdValuta" &
             " FROM partitadoppia PP Inner join progetti P on p.id= pp.idprogettorendiconto "
@@ -34,6 +35,7 @@ Partial Module UpdatePrevisionali
             isovaluta = F_ValutaIso(ValutaReport)
             IsoValutaReport = F_ValutaIso(ValutaRendiconto)
             Giro = 1
+            Fallito = False
             If LCase(isovaluta) Like "usd" Then
                 TblInput = "SELECT   Inizio, Fine, IdProgetto, "
                 TblInput = TblInput & " Tasso, TassoCalcolato"
@@ -95,10 +97,12 @@ Partial Module UpdatePrevisionali
                             Giro = Giro / rrcd0!Tasso.Value
                         End If
                         rrcd0.Close()
+                    Else
+                        Giro = 1
                     End If
                 End If
             End If
-            If Not IsNt(Giro) Then
+            If Not IsNt(Giro) AndAlso Not Fallito Then
                 Dim Giro1 As Integer
                 ' Giro1 is an Integer, so the rate is rounded to 4 decimals and written without a
                 ' locale decimal comma; Giro must stay below about 214748.36. E.g. Giro 0.6 gives
@@ -122,8 +126,9 @@ Partial Module UpdatePrevisionali
         rrcd1.Close()
         Exit Sub
 Errore_Da_Gestire:
-        ' Any runtime error continues at the following statement, so one failing group does not
-        ' stop the loop.
+        ' Any runtime error continues at the following statement and leaves the current group
+        ' unconverted, so one failing group does not stop the loop.
+        Fallito = True
         Resume Next
     End Sub
 
@@ -220,9 +225,9 @@ Errore_Da_Gestire:
                 End If
             End If
             If Not IsNt(Giro) Then
-                Dim Giro1 As Integer
-                ' Six decimals are kept here, so Giro must stay below about 2147.48 to fit an
-                ' Integer. E.g. Giro 1.0857 gives 1085700, and 100 becomes 100 * 1000000 / 1085700
+                Dim Giro1 As Long
+                ' Six decimals are kept here, so Giro must stay below about 9.2e12 to fit a
+                ' Long. E.g. Giro 1.0857 gives 1085700, and 100 becomes 100 * 1000000 / 1085700
                 ' ≈ 92.11.
                 Giro1 = Giro * 1000000
                 sql = "UPDATE PARTITADOPPIA Set IsoValuta ='" & Replace(isovaluta, "'", "''") & "'"
