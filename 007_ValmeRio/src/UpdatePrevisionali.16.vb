@@ -95,12 +95,15 @@ Partial Module UpdatePrevisionali
         cn.Execute(sql)
         Exit Sub
 L0:
+        Dim ErrNumero As Integer = Err.Number
+        Dim ErrOrigine As String = Err.Source
+        Dim ErrDescrizione As String = Err.Description
 
         SalvaInTxtComando(sql)
 
-        ' Each failing statement is logged and execution continues with the next one, so later
-        ' updates still run even if an earlier subtraction failed.
-        Resume Next
+        ' The failing statement is logged and the error is passed on to the caller, so no later
+        ' update runs on a partly computed SpeseD.
+        Err.Raise(ErrNumero, ErrOrigine, ErrDescrizione)
 
 
     End Sub
