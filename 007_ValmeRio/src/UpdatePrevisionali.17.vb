@@ -501,14 +501,15 @@ Partial Module UpdatePrevisionali
         ' This keeps the normal path from falling into the error handler.
         Exit Sub
 SICVAATANICULOVOI:
+        ' The error is kept first: SalvaInTxtComando calls IsNt, which clears Err.
+        Dim ErrEccezione As Exception = Err.GetException()
         ' sql is rebuilt just before each Execute, so it holds the text of the statement that
         ' failed.
         Call SalvaInTxtComando(sql)
 
-        ' Resume Next continues with the statement after the failing one. A failed step therefore
-        ' leaves its column partly computed while the later steps still run, and the caller sees
-        ' no error.
-        Resume Next
+        ' The error is passed on to the caller, so the steps after the failing one do not run
+        ' and the caller sees the failure.
+        Throw ErrEccezione
     End Sub
 
 
