@@ -6,8 +6,8 @@ Partial Module UpdatePrevisionali
     ''' </summary>
     Public Sub Update_SuccessiviOpenCY(ByVal C_Progetto As Double, ByVal AnnoC As Integer)
 
-        ' A failed command is written to the text log and execution resumes at the next statement,
-        ' so later steps still run on a partly updated table.
+        ' A failed command is written to the text log and raised to the caller, so later steps do
+        ' not run.
         On Error GoTo errori
 
         ' This must run first, since each following statement subtracts one month from the value
@@ -137,9 +137,13 @@ Partial Module UpdatePrevisionali
         Exit Sub
 
 errori:
+        ' The error is kept first: SalvaInTxtComando calls IsNt, which clears Err.
+        Dim ErrNumero As Integer = Err.Number
+        Dim ErrOrigine As String = Err.Source
+        Dim ErrDescrizione As String = Err.Description
 
         SalvaInTxtComando(sql)
-        Resume Next
+        Err.Raise(ErrNumero, ErrOrigine, ErrDescrizione)
 
     End Sub
 
@@ -164,12 +168,13 @@ errori:
         cn.Execute(sql)
 
         ' Each pass writes one Mese column and only hits rows whose end date falls in that month.
-        ' This clears the end month on every row of the end year, whatever its leftover.
+        ' This sets a NULL end month to 0 on rows of the end year, so the leftover can be added to it.
         For i As Integer = 1 To 12
 
             sql = "Update previsionaleanno Set Mese" & i & vbNullString & "  =0 "
             sql = sql & vbCrLf & " Where ANNO = " & " (Select Year(IdDateProroga) from Progetti P Where " & "" & " id  = Previsionaleanno." & "" & "idproposta" & ")"
             sql = sql & vbCrLf & " and" & " (Select Month(IdDateProroga) from Progetti P Where " & "" & " id  = Previsionaleanno." & "" & "idproposta" & ")=" & i
+            sql = sql & vbCrLf & " and Mese" & i & " IS NULL"
             If IsNt(C_Progetto) = False Then
                 sql = sql & vbCrLf & " AND  "
                 sql = sql & vbCrLf & "  IdProposta=" & C_Progetto
@@ -179,7 +184,7 @@ errori:
         Next i
 
 
-        ' Because of the zeroing above, the end month ends up holding just Successivo. Rows whose
+        ' The end month ends up holding its own amount plus Successivo. Rows whose
         ' Successivo was not rewritten above are tested on their stored value.
         For i As Integer = 1 To 12
             sql = "Update previsionaleanno Set Mese" & i & vbNullString & "  =Mese" & i & " + Successivo "
