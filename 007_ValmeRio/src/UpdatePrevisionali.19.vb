@@ -66,9 +66,10 @@ Partial Module UpdatePrevisionali
         End If
         cn.Execute(sql)
 
-        ' Spans of 30 days or fewer count as one month. For example, 20/01 to 05/02 would
-        ' otherwise give 2.
-        sql = "UPDATE PrevisionaleAnno set Mesi = 1 where  DATEDIFF(Day, DataINi, DataFin) <= 30"
+        ' Spans of 0 to 30 days count as one month. For example, 20/01 to 05/02 would
+        ' otherwise give 2. A project that ended before DataIni keeps Mesi 0, and the PMese
+        ' division below then gives NULL, which becomes 0.
+        sql = "UPDATE PrevisionaleAnno set Mesi = 1 where  DATEDIFF(Day, DataINi, DataFin) <= 30 AND DATEDIFF(Day, DataINi, DataFin) >= 0"
         If IsNt(C_Progetto) = False Then
             sql = sql & vbCrLf & "  AND  idProposta = " & C_Progetto
         End If
@@ -121,8 +122,8 @@ Partial Module UpdatePrevisionali
         cn.Execute(sql)
 
 
-        ' From here on errors are skipped without logging, so an existing PrevInseriti view does
-        ' not stop the run, and no later command reaches errore.
+        ' Errors creating the view are skipped without logging, so an existing PrevInseriti view
+        ' does not stop the run; later commands go to errore again.
         On Error Resume Next
         sql = "CREATE VIEW PrevInseriti AS  ("
         sql = sql & vbCrLf & " Select IdProposta, ANNO ,SUM(Mese1+mese2+mese3+mese4+mese5+mese6+mese7+mese8+mese9+mese10+mese11+mese12) AS Preview"
@@ -131,6 +132,7 @@ Partial Module UpdatePrevisionali
         sql = sql & vbCrLf & " HAVING SUM(Mese1+mese2+mese3+mese4+mese5+mese6+mese7+mese8+mese9+mese10+mese11+mese12)<>0"
         sql = sql & vbCrLf & " )"
         cn.Execute(sql)
+        On Error GoTo errore
 
         AnnoSuccessivo = Year(Today)
 
@@ -186,7 +188,7 @@ Partial Module UpdatePrevisionali
         sql = "Update previsionaleanno Set "
         ' Spreads the remaining budget over the months. For example, Budget 1200, Precedente 0 and
         ' Mesi 12 give 100.00.
-        sql = sql & vbCrLf & "  PMese =   ROUND( (PrevisionaleAnno.Budget-PrevisionaleAnno.Precedente) / PrevisionaleAnno.Mesi, 2)  "
+        sql = sql & vbCrLf & "  PMese =   ROUND( (PrevisionaleAnno.Budget-PrevisionaleAnno.Precedente) / NULLIF(PrevisionaleAnno.Mesi, 0), 2)  "
         sql = sql & vbCrLf & ", Successivo = 0"
         sql = sql & vbCrLf & " WHERE "
         sql = sql & vbCrLf & " Sino = 1"
@@ -205,7 +207,7 @@ Partial Module UpdatePrevisionali
 
 
         sql = "Update previsionaleanno Set "
-        sql = sql & vbCrLf & "  PMese =   ROUND( (PrevisionaleAnno.Budget-PrevisionaleAnno.Precedente) / PrevisionaleAnno.Mesi, 2)  "
+        sql = sql & vbCrLf & "  PMese =   ROUND( (PrevisionaleAnno.Budget-PrevisionaleAnno.Precedente) / NULLIF(PrevisionaleAnno.Mesi, 0), 2)  "
         sql = sql & vbCrLf & " WHERE "
         sql = sql & vbCrLf & " Sino = 1"
         sql = sql & vbCrLf & " AND ANNO >= " & AnnoInizio
@@ -221,7 +223,7 @@ Partial Module UpdatePrevisionali
 
 
         sql = "Update previsionaleanno Set "
-        sql = sql & vbCrLf & "  PMese =   ROUND( (PrevisionaleAnno.Budget-PrevisionaleAnno.Precedente) / PrevisionaleAnno.Mesi, 2)  "
+        sql = sql & vbCrLf & "  PMese =   ROUND( (PrevisionaleAnno.Budget-PrevisionaleAnno.Precedente) / NULLIF(PrevisionaleAnno.Mesi, 0), 2)  "
         sql = sql & vbCrLf & " WHERE "
         sql = sql & vbCrLf & " Sino = 1"
         sql = sql & vbCrLf & " AND ANNO >= " & AnnoInizio
