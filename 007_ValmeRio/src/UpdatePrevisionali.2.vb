@@ -493,15 +493,15 @@ Partial Module UpdatePrevisionali
         ' Amounts are converted only when no project is chosen, because rows from different
         ' projects are then shown together. With a single project they stay in that project's
         ' report currency, which matches the Valuta label set further down. This block converts
-        ' GlobalBudget and each Mese/Spese column.
+        ' GlobalBudget, Spent and each Mese/Spese column.
         If IsNt(C_progetto) = True Then
             sql = "UPDATE MEP" & NomePc & "  "
             sql = sql + vbCrLf + " set GlobalBudget"
             ' This divides by the project's rate. For example, a budget of 1000 with TassoBudget
             ' 1.25 becomes 800. A NULL rate gives NULL. A zero rate makes the statement fail, and
-            ' the handler at L0 then skips it, leaving every row unconverted. Rows with IdValuta
+            ' the handler at L0 then stops the report. Rows with IdValuta
             ' of 1001 or below keep their amounts.
-            sql = sql + vbCrLf + " = GlobalBudget *1/TassoBudget where idValuta > 1001"
+            sql = sql + vbCrLf + " = GlobalBudget *1/TassoBudget, Spent = Spent *1/TassoBudget where idValuta > 1001"
             cn.Execute(sql)
 
             ' Conversione dei Dati in euro
@@ -581,7 +581,7 @@ Partial Module UpdatePrevisionali
         ' The export reads the MEP table, so it must run before the DROP below.
         XLS_MepRapido(C_progetto, anni, Dataini, datafin, C_Sede, Valuta)
 
-        ' The DROP also runs when the export failed, because the handler resumes here.
+        ' The DROP is skipped when a step failed; the next run drops the table before creating it.
         sql = "DROP TABLE MEP" & NomePc
         cn.Execute(sql)
 
@@ -589,7 +589,7 @@ Partial Module UpdatePrevisionali
         GoTo Fine69
 
 L0:
-        Resume Next
+        MsgBox(Err.Description)
 Fine69:
 
     End Sub
