@@ -393,8 +393,21 @@ Partial Module UpdatePrevisionali
         cn.Execute(sql)
 
 
-        ' Past years only. OverSpent = Precedente + Mese1..Mese12 − Budget, written only when
-        ' positive. Example: Precedente 10, months 100 and budget 90 give 20.
+        ' Past years only. OverSpent starts from 0, then OverSpent = Precedente + Mese1..Mese12 − Budget,
+        ' written only when positive. Example: Precedente 10, months 100 and budget 90 give 20.
+        sql = "UPDATE PrevisionaleAnno Set OverSpent= 0"
+        If PChiusi Then
+            sql &= vbCrLf & " WHERE ANNO <" & Year(Today)
+        Else
+            sql &= vbCrLf & " WHERE ANNO <" & Year(Id_DataEsercizio)
+        End If
+
+        If Not IsNt(C_Progetto) Then
+            sql &= vbCrLf & " and IdProposta=" & C_Progetto
+        End If
+
+        cn.Execute(sql)
+
         sql = "UPDATE PrevisionaleAnno Set OverSpent= (Precedente+Mese1+Mese2+ Mese3+ Mese4+ Mese5+ Mese6+ Mese7+ Mese8+ Mese9+ Mese10+ Mese11+ Mese12) - Budget"
         If PChiusi Then
             sql &= vbCrLf & " WHERE ANNO <" & Year(Today)
@@ -410,7 +423,7 @@ Partial Module UpdatePrevisionali
         cn.Execute(sql)
 
 
-        ' Rows that are not overspent keep any earlier OverSpent value. Only NULLs become 0.
+        ' Rows outside the past years above keep any earlier OverSpent value. Only NULLs become 0.
         sql = "UPDATE PrevisionaleAnno Set OverSpent= 0 where OverSpent is NULL"
         cn.Execute(sql)
 
