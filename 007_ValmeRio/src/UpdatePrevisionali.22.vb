@@ -29,7 +29,7 @@ Partial Module UpdatePrevisionali
         sql = sql & vbCrLf & "               where "
         sql = sql & vbCrLf & "              (Idconto=PrevisionaleAnno.Idconto))"
         sql = sql & vbCrLf & " WHERE (previsionaleanno.idrisorsa = "
-        sql = sql & vbCrLf & "              (Select Min(idrisorsa) as idrisorsa from PrevisionaleAnno "
+        sql = sql & vbCrLf & "              (Select Min(idrisorsa) as idrisorsa from PrevisionaleAnno AS P1 "
         sql = sql & vbCrLf & "              WHERE (Idconto=PrevisionaleAnno.Idconto)"
         sql = sql & vbCrLf & "              AND (ANNO=PrevisionaleAnno.ANNO)"
         sql = sql & vbCrLf & "      ))"
