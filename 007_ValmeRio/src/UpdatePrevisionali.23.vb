@@ -236,10 +236,10 @@ Partial Module UpdatePrevisionali
         cn.Execute(sql)
 
         ' This must run after the copy above and before the insert back, or the account's year
-        ' would end up twice. Every row of the account and year is deleted, whatever its
-        ' IdRisorsa.
+        ' would end up twice. Only rows of the account, year and IdRisorsa copied above are
+        ' deleted.
         sql = "delete from Previsionaleanno where exists (Select idconto from TmpPrevAnno" & NomePc
-        sql = sql & " where idconto =previsionaleanno.idconto and anno = previsionaleanno.anno)"
+        sql = sql & " where idconto =previsionaleanno.idconto and anno = previsionaleanno.anno and idrisorsa = previsionaleanno.idrisorsa)"
         cn.Execute(sql)
         ' One sede, the smallest, is used for all years of the account.
         sql = "UPDATE TmpPrevAnno" & NomePc & " SET  IdSedecompetenza = (Select Min(IdSedeCompetenza) FROM TmpPrevAnno" & NomePc & "  where idconto = TmpPrevAnno" & NomePc & ".idconto)"
