@@ -224,7 +224,7 @@ Partial Module UpdatePrevisionali
 
             sql += vbCrLf & " Where Previsionaleanno.idrisorsa = 1 "
             sql += vbCrLf & " AND Previsionaleanno.idsedecompetenza > 1 "
-            sql += vbCrLf & " and NOT EXISTS (Select  idsedecompetenza   from Previsionaleanno "
+            sql += vbCrLf & " and NOT EXISTS (Select  idsedecompetenza   from Previsionaleanno pp"
             sql += vbCrLf & "                 where idconto = previsionaleanno.idconto  "
             sql += vbCrLf & "                 AND Anno = previsionaleanno.Anno  "
             sql += vbCrLf & "                 AND IdSedecompetenza = 1  "
