@@ -77,6 +77,7 @@ Partial Module UpdatePrevisionali
             sql = sql & vbCrLf & " and (idconto = PrevisionaleAnno.idconto)"
             sql = sql & vbCrLf & " and ( IdRisorsa = PrevisionaleAnno.IdRisorsa)"
             sql = sql & vbCrLf & " and ( idsedecompetenza = PrevisionaleAnno.idsedecompetenza)"
+            sql = sql & vbCrLf & " and ( IdProposta = PrevisionaleAnno.IdProposta)"
             sql = sql & vbCrLf & " )"
             ' Rows with no matching previous-year row keep their current Precedente and do not
             ' become NULL. SUM yields NULL when nothing matches.
@@ -88,6 +89,7 @@ Partial Module UpdatePrevisionali
             sql = sql & vbCrLf & " and (idconto = PrevisionaleAnno.idconto)"
             sql = sql & vbCrLf & " and ( IdRisorsa = PrevisionaleAnno.IdRisorsa)"
             sql = sql & vbCrLf & " and ( idsedecompetenza = PrevisionaleAnno.idsedecompetenza)"
+            sql = sql & vbCrLf & " and ( IdProposta = PrevisionaleAnno.IdProposta)"
             sql = sql & vbCrLf & " ) IS NULL"
             sql = sql & vbCrLf & " AND ( IdRisorsa = 1) "
             sql = sql & vbCrLf & " and ANNO =" & Anno
@@ -120,6 +122,8 @@ Partial Module UpdatePrevisionali
             sql = sql & vbCrLf & " and NOT EXISTS (Select  idsedecompetenza   from Previsionaleanno pp"
             sql = sql & vbCrLf & "                where idconto = previsionaleanno.idconto  "
             sql = sql & vbCrLf & "                AND Anno = previsionaleanno.Anno "
+            sql = sql & vbCrLf & "                AND IdProposta = previsionaleanno.IdProposta "
+            sql = sql & vbCrLf & "                AND IdRisorsa = previsionaleanno.IdRisorsa "
             sql = sql & vbCrLf & "                AND IdSedecompetenza = 1  "
             sql = sql & vbCrLf & "                  ) "
             sql = sql & vbCrLf & " and IdProposta=" & C_progetto
@@ -167,6 +171,7 @@ Partial Module UpdatePrevisionali
         sql = sql & vbCrLf & " and (idconto = PrevisionaleAnno.idconto)"
         sql = sql & vbCrLf & " and ( IdRisorsa = 7)"
         sql = sql & vbCrLf & " and ( idsedecompetenza = 1)"
+        sql = sql & vbCrLf & " and ( IdProposta = PrevisionaleAnno.IdProposta)"
         sql = sql & vbCrLf & " )"
         sql = sql & vbCrLf & " Where   ( IdRisorsa = 7)"
         sql = sql & vbCrLf & "AND NOT  (Select "
@@ -177,6 +182,7 @@ Partial Module UpdatePrevisionali
         sql = sql & vbCrLf & " and (idconto = PrevisionaleAnno.idconto)"
         sql = sql & vbCrLf & " and ( IdRisorsa = 7)"
         sql = sql & vbCrLf & " and ( idsedecompetenza = 1)"
+        sql = sql & vbCrLf & " and ( IdProposta = PrevisionaleAnno.IdProposta)"
         sql = sql & vbCrLf & " ) IS NULL"
         sql = sql & vbCrLf & " and ANNO >" & Anno1
         sql = sql & vbCrLf & " and IdProposta=" & C_progetto
