@@ -161,7 +161,7 @@ L0:
         sql = "UPDATE PrevisionaleAnno"
         sql = sql & vbCrLf & "    SET " & "SpeseD" & " = 0 "
         If Not IsNt(C_Progetto) Then
-            sql = sql & vbCrLf & " and IdProposta=" & C_Progetto
+            sql = sql & vbCrLf & " WHERE IdProposta=" & C_Progetto
         End If
         cn.Execute(sql)
 
