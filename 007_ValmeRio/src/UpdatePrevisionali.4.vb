@@ -146,7 +146,7 @@ L2:     i = 1
 
         Loop While i <= 11
 
-L3:     On Error GoTo L0
+L3:     On Error GoTo L1
 
 ' December drops every ledger line whose transaction also posts to the opening account or to
 ' either closing account.
@@ -852,14 +852,6 @@ L20:    sql = "UPDATE PrevisionaleAnno"
         End If
         cn.Execute(sql)
 
-        ' Successivo is cleared first so that rows where nothing remains, or where the budget is
-        ' overspent, end up at 0 rather than keeping an old value.
-        sql = "UPDATE PrevisionaleAnno set Successivo =0"
-        If Not IsNt(C_Progetto) Then
-            sql = sql & vbCrLf & " WHERE IdProposta=" & C_Progetto
-
-        End If
-        cn.Execute(sql)
         'Progetti
         sql = "UPDATE PrevisionaleAnno set Mese1=Spese1 "
         ' Rows with idrisorsa 7 get their actuals copied into the monthly figures in every year,
@@ -947,8 +939,8 @@ L20:    sql = "UPDATE PrevisionaleAnno"
         End If
         cn.Execute(sql)
 
-        ' Precedente takes the previous year's Successivo from the row with the same account,
-        ' resource and competence site. Rows without such a row are skipped by the IS NULL guard
+        ' Precedente takes the previous year's Successivo from the row with the same project,
+        ' account, resource and competence site. Rows without such a row are skipped by the IS NULL guard
         ' and keep their value. If more than one previous-year row matches, the subquery fails,
         ' and the statement is logged by the handler at L1.
         sql = "UPDATE PrevisionaleAnno set Precedente ="
@@ -960,6 +952,7 @@ L20:    sql = "UPDATE PrevisionaleAnno"
         sql = sql & vbCrLf & " and (idconto = PrevisionaleAnno.idconto)"
         sql = sql & vbCrLf & " and ( IdRisorsa = PrevisionaleAnno.IdRisorsa)"
         sql = sql & vbCrLf & " and ( idsedecompetenza = PrevisionaleAnno.idsedecompetenza)"
+        sql = sql & vbCrLf & " and ( IdProposta = PrevisionaleAnno.IdProposta)"
         sql = sql & vbCrLf & " )"
         sql = sql & vbCrLf & " WHERE NOT "
         sql = sql & vbCrLf & " (Select "
@@ -970,6 +963,7 @@ L20:    sql = "UPDATE PrevisionaleAnno"
         sql = sql & vbCrLf & " and (idconto = PrevisionaleAnno.idconto)"
         sql = sql & vbCrLf & " and ( IdRisorsa = PrevisionaleAnno.IdRisorsa)"
         sql = sql & vbCrLf & " and ( idsedecompetenza = PrevisionaleAnno.idsedecompetenza)"
+        sql = sql & vbCrLf & " and ( IdProposta = PrevisionaleAnno.IdProposta)"
         sql = sql & vbCrLf & " )"
         sql = sql & vbCrLf & " IS NULL"
 
@@ -985,6 +979,15 @@ L20:    sql = "UPDATE PrevisionaleAnno"
         sql = sql & vbCrLf & " where idrisorsa = 7"
         If Not IsNt(C_Progetto) Then
             sql = sql & vbCrLf & " and IdProposta=" & C_Progetto
+        End If
+        cn.Execute(sql)
+
+        ' Successivo is cleared first so that rows where nothing remains, or where the budget is
+        ' overspent, end up at 0 rather than keeping an old value.
+        sql = "UPDATE PrevisionaleAnno set Successivo =0"
+        If Not IsNt(C_Progetto) Then
+            sql = sql & vbCrLf & " WHERE IdProposta=" & C_Progetto
+
         End If
         cn.Execute(sql)
 
