@@ -351,6 +351,9 @@ Partial Module UpdatePrevisionali
             If IsNt(IdProgetto) = False Then
                 sql += vbCrLf & " where ProgettiTransfers.IdProgetto=" & IdProgetto
             End If
+            If IsNt(AnnoPrev) = False Then
+                sql += vbCrLf & " AND ProgettiTransfers.Anno=" & AnnoPrev
+            End If
             cn.Execute(sql)
 
             ' SpeseP sums the matching entries dated in any year before the row's anno, and SpeseD
