@@ -7,9 +7,8 @@ Partial Module UpdatePrevisionali
     ''' project; otherwise all projects are processed.
     ''' </summary>
     Public Sub Update_Introiti(ByRef c_progetto As Double)
-        ' Any runtime error jumps to errore, whose Resume Next continues at the statement after
-        ' the one that failed. A failed UPDATE therefore leaves its column as it was, the
-        ' remaining steps still run, and no error reaches the caller.
+        ' Any runtime error jumps to errore, which closes rrcd30 if it is still open and passes
+        ' the error on to the caller. The remaining steps do not run.
         On Error GoTo errore
 
         Dim ID_PROGETTO As Double
@@ -753,6 +752,8 @@ Partial Module UpdatePrevisionali
         ' Keeps the normal path from falling into the errore handler.
         Exit Sub
 errore:
-        Resume Next
+        Dim errore_ex As Exception = Err.GetException()
+        If rrcd30.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd30.Close()
+        Throw errore_ex
     End Sub
 End Module
