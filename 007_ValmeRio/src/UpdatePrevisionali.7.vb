@@ -204,10 +204,14 @@ Partial Module UpdatePrevisionali
     ' All monthly steps filter on AnnoPrev rather than on the Anno argument. Rows inserted above
     ' are updated only when their ANNO equals AnnoPrev.
     sql = sql & vbCrLf & " ) WHERE Anno = " & AnnoPrev
-    ' When a project is selected, only that proposal's rows are updated. With no project, every
-    ' row of the year is updated.
+    ' When a project is selected, only that proposal's rows, and its linked proposals when the
+    ' union option is on, are updated. With no project, every row of the year is updated.
     If IsNt(Id_Progetto) = False Then
-      sql = sql & vbCrLf & " and IdProposta=" & Id_Progetto
+      sql = sql & vbCrLf & " and (IdProposta=" & Id_Progetto
+      If S_Unione = True Then
+        sql = sql & vbCrLf & Stringa_UnioneIDProposta
+      End If
+      sql = sql & vbCrLf & " )"
     End If
     cn.Execute(sql)
 
@@ -220,7 +224,11 @@ Partial Module UpdatePrevisionali
     sql = sql & vbCrLf & " AND MONTH(DataTransazione) =2"
     sql = sql & vbCrLf & " ) WHERE Anno = " & AnnoPrev
     If IsNt(Id_Progetto) = False Then
-      sql = sql & vbCrLf & " and IdProposta=" & Id_Progetto
+      sql = sql & vbCrLf & " and (IdProposta=" & Id_Progetto
+      If S_Unione = True Then
+        sql = sql & vbCrLf & Stringa_UnioneIDProposta
+      End If
+      sql = sql & vbCrLf & " )"
     End If
     cn.Execute(sql)
 
