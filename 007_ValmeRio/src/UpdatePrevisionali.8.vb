@@ -11,6 +11,7 @@ Partial Module UpdatePrevisionali
 
         ' One handler covers the whole routine, so the five blocks run independently. An insert
         ' already executed stays in the table even if a later block fails.
+        Dim ErrPrimo As Exception = Nothing
         On Error GoTo errore
         'Transfers tra ONG Progetti
         If IsNt(F_ContoTransfers) = False Then
@@ -687,13 +688,18 @@ Partial Module UpdatePrevisionali
 
         End If
 
+        If ErrPrimo IsNot Nothing Then
+            On Error GoTo 0
+            Throw ErrPrimo
+        End If
         ' Keeps the normal path out of the handler. Reaching Resume Next with no error pending
         ' raises a runtime error of its own.
         Exit Sub
 errore:
         ' Resume Next continues at the statement after the one that failed. A failing statement
         ' inside a block, including cn.Execute, is skipped, the next block still runs, and the
-        ' caller is never told which insert did not happen.
+        ' first error is passed on to the caller once all blocks have run.
+        If ErrPrimo Is Nothing Then ErrPrimo = Err.GetException()
         Resume Next
     End Sub
 
