@@ -150,7 +150,7 @@ Partial Friend Class TransfersAcquistoValuta
 
                 End If
 
-                If Not IsNothing.IsNt(Bankcharges.Text) Then
+                If Not IsNothing.IsNt(Bankcharges.Text) And Not IsNothing.IsNt(AmountInEuro.Text) Then
 
                     NettoCambiato.Text = FormatNumber((AmountInEuro.Text + 0 - (Bankcharges.Text + 0)), 2)
                 End If
@@ -164,6 +164,7 @@ Partial Friend Class TransfersAcquistoValuta
 
             Else
                 Bankcharges.Text = FormatNumber(0, 2)
+                If Not IsNothing.IsNt(AmountInEuro.Text) Then NettoCambiato.Text = FormatNumber((AmountInEuro.Text + 0), 2)
                 DcSpese.Focus()
             End If
         End If
