@@ -41,17 +41,17 @@ Partial Friend Class TransfersInviaPR
 		Else
 			grossbirr.Text = FormatNumber(grossbirr.Text, 2)
 		End If
-		If Not IsNumeric(NetTransferred.Text) Then
+		If Not IsNumeric(NetTransferred.Text) And Not IsNt(NetTransferred.Text) Then
 			NetTransferred.Text = "0,00"
 		End If
 		
-		If Not IsNt(NetTransferred.Text) Then
+		If Not IsNt(NetTransferred.Text) AndAlso CDbl(NetTransferred.Text) <> 0 Then
 			' The rate is gross over net, rounded to 6 places. For example, 1.000,00 / 25,00 gives
 			' 40,000000.
 			xRate_C = Math.Round(CDbl(grossbirr.Text) / CDbl(NetTransferred.Text), 6)
 			ExchangeRate.Text = FormatNumber(xRate_C, 6)
 		Else
-			' With no net amount the rate falls back to 1.
+			' With no net amount, or a zero one, the rate falls back to 1.
 			xRate_C = 1
 			ExchangeRate.Text = FormatNumber(xRate_C, 6)
 		End If
@@ -83,6 +83,7 @@ Partial Friend Class TransfersInviaPR
 					.Select(0, Len(.Text))
 				End With
 				IdDataBilancio.Focus()
+				Exit Sub
 			ElseIf valida Then 
 				IdDataBilancio.Text = Val_Data
 				If Not IsNt(IdDataBilancio.Text) Then
@@ -362,7 +363,8 @@ Partial Friend Class TransfersInviaPR
 	
 	Private Sub Salva_Trasf_HqToHq()
 		Dim Rs12 As ADODB.Recordset
-		On Error Resume Next
+		Dim Invertito As Boolean
+		On Error GoTo ErrSalva
 		Rs12 = New ADODB.Recordset
 		' IdSede1 is set only when a new row is added. An edited row keeps its stored office,
 		' which also feeds the id key.
@@ -382,6 +384,7 @@ Partial Friend Class TransfersInviaPR
 			' Amounts are negated before they are written and negated again after the save, so the
 			' table holds the opposite sign of what the form shows.
 			Call InvertiSegno()
+			Invertito = True
 			.Fields("Iddate").Value = Iddate.Text
 			.Fields("grossTransferred").Value = NetTransferred.Text
 			' Fields not entered on this form get fixed values: zero charges, rate 1 for the other
@@ -389,7 +392,7 @@ Partial Friend Class TransfersInviaPR
 			.Fields("Transfercharges").Value = 0
 			.Fields("NetTransferred").Value = NetTransferred.Text
 			.Fields("grossbirr").Value = grossbirr.Text
-			.Fields("bankcharges").Value = Bankcharges.Text
+			If Not IsNt(Bankcharges.Text) Then .Fields("bankcharges").Value = Bankcharges.Text
 			.Fields("Received").Value = received.Text
 			.Fields("ExchangeRate").Value = Math.Round(CDbl(ExchangeRate.Text), 6)
 			If Not IsNt(Numerotransazione.Text) Then
@@ -426,6 +429,16 @@ Partial Friend Class TransfersInviaPR
 		' This second negation puts back the signs shown before saving, because each call
 		' multiplies by -1.
 		Call InvertiSegno()
+		Exit Sub
+ErrSalva:
+		' A failed save is shown; the pending row is dropped and the signs flipped back.
+		MsgBox(Err.Description, MsgBoxStyle.Critical)
+		Resume AnnullaSalva
+AnnullaSalva:
+		On Error Resume Next
+		If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+		rrcd1.Close()
+		If Invertito Then Call InvertiSegno()
 	End Sub
 	
 End Class
