@@ -75,12 +75,12 @@ Partial Friend Class TransfersLoanHq
         TblInput = TblInput & " WHERE  "
         ' Like and = share precedence and bind left to right, so this compares the Like result
         ' with 0. The first branch runs when the lower-cased company name is not exactly
-        ' "emergency", and its opening parenthesis is closed after the project and key
-        ' filters.
+        ' "emergency". Both branches open the parenthesis that is closed after the project and
+        ' key filters.
         If LCase(Nome_Azienda) Like "emergency" = 0 Then
             TblInput = TblInput & " ( conti.idmastro = 4"
         Else
-            TblInput = TblInput & " gruppicoge.budgetitem like '050.030%'"
+            TblInput = TblInput & " ( gruppicoge.budgetitem like '050.030%'"
         End If
         TblInput = TblInput & " and conti.idprogetto = 10000001"
         ' Keys ending in .0 or .00 are left out, as report codes are in the bank list.
@@ -173,7 +173,7 @@ Partial Friend Class TransfersLoanHq
         If LCase(Nome_Azienda) Like "emergency" = 0 Then
             TblInput = TblInput & " ( conti.idmastro = 4"
         Else
-            TblInput = TblInput & " gruppicoge.budgetitem like '050.030%'"
+            TblInput = TblInput & " ( gruppicoge.budgetitem like '050.030%'"
         End If
         TblInput = TblInput & " and conti.idprogetto = 10000001"
         TblInput = TblInput & " and not conti.idchiave  like '%.0' and not conti.idchiave  like '%.00'"
