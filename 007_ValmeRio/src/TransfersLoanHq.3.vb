@@ -44,6 +44,7 @@ Partial Class TransfersLoanHq
 
         Dim numerotransizione As Double
         Dim SedecshLoco As Double
+        Dim InTrans As Boolean
 
 
         ' Dates are checked before anything is deleted, so a rejected date leaves the rows already
@@ -56,7 +57,11 @@ Partial Class TransfersLoanHq
 
         ' When editing, the old rows are deleted and rewritten under the same number and sede. For
         ' a new entry numerotransizione starts at 0, and whatever AggiornaProgressivoPrimaNota
-        ' leaves in it becomes the number of every row written below.
+        ' leaves in it becomes the number of every row written below. Until the commit below, a
+        ' failure rolls back the delete and the rows already written.
+        On Error GoTo Errore
+        cn.BeginTrans()
+        InTrans = True
         If IsNt(N_transizione) = False Then
             numerotransizione = N_transizione
             ' An edited transaction keeps the sede it was saved under; a new one takes
@@ -74,7 +79,6 @@ Partial Class TransfersLoanHq
         End If
         ' This query only supplies an updatable keyset recordset on partitadoppia for AddNew; rows
         ' it might return are never read. A failing row, rate lookup or link row jumps to Errore.
-        On Error GoTo Errore
         TblOutput = "select * from partitadoppia where idtransazione =0"
         rrcd4.Open(TblOutput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         'Aggiorno Prima Nota
@@ -432,6 +436,8 @@ Partial Class TransfersLoanHq
 
         ' rrcd4 is closed before P_AggiornaLoco runs and before the link table is opened.
         rrcd4.Close()
+        cn.CommitTrans()
+        InTrans = False
 
         Numerotransazione.Text = numerotransizione
 
@@ -477,12 +483,17 @@ L0:
         Resume L0
 Errore:
         ' The error is shown instead of the record number. The row being added is dropped and the
-        ' recordset closed, so the next save can open it again.
-        MsgBox(Err.Description)
+        ' recordset closed, so the next save can open it again. Before the commit the old rows
+        ' come back and the error goes to Command1_Click, which stops the save there.
+        Dim ErrNumero As Integer = Err.Number
+        Dim ErrTesto As String = Err.Description
         If rrcd4.State <> 0 Then
             If rrcd4.EditMode <> 0 Then rrcd4.CancelUpdate()
             rrcd4.Close()
         End If
+        If Not InTrans Then MsgBox(ErrTesto) : Exit Sub
+        cn.RollbackTrans()
+        Err.Raise(ErrNumero, , ErrTesto)
     End Sub
 
 
