@@ -32,6 +32,10 @@ Partial Friend Class TransfersInviaPR
             Exit Sub
         End If
 
+        ' Until the commit below, a failing row or rate lookup rolls back the delete and the rows
+        ' already written, and the error goes to Command1_Click.
+        On Error GoTo Errore
+        cn.BeginTrans()
         If IsNt(N_transizione) = False Then
             NumTrans = N_transizione
             SedeTrans = Sede_Passaggio
@@ -109,6 +113,7 @@ Partial Friend Class TransfersInviaPR
 
         rrcd4.Fields.Item("DValuta").Value = rrcd4.Fields.Item("importodepositi").Value * 0
         rrcd4.Fields.Item("AValuta").Value = rrcd4.Fields.Item("importoprelievi").Value * 0
+        On Error GoTo Errore
 
         rrcd4.Fields.Item("Darerendiconto").Value = rrcd4.Fields.Item("importodepositi").Value * F_TassoRendiconto(ValutaIdeale.StringaValuta(rrcd4.Fields.Item("IdValuta").Value), rrcd4.Fields.Item("DataReport").Value, rrcd4.Fields.Item("idprogettorendiconto").Value)
         rrcd4.Fields.Item("AvereRendiconto").Value = rrcd4.Fields.Item("importoprelievi").Value * F_TassoRendiconto(ValutaIdeale.StringaValuta(rrcd4.Fields.Item("IdValuta").Value), rrcd4.Fields.Item("DataReport").Value, rrcd4.Fields.Item("idprogettorendiconto").Value)
@@ -178,6 +183,7 @@ Partial Friend Class TransfersInviaPR
 
         rrcd4.Fields.Item("DValuta").Value = rrcd4.Fields.Item("importodepositi").Value * 0
         rrcd4.Fields.Item("AValuta").Value = rrcd4.Fields.Item("importoprelievi").Value * 0
+        On Error GoTo Errore
 
         rrcd4.Fields.Item("Darerendiconto").Value = rrcd4.Fields.Item("importodepositi").Value * F_TassoRendiconto(ValutaIdeale.StringaValuta(rrcd4.Fields.Item("IdValuta").Value), rrcd4.Fields.Item("DataReport").Value, rrcd4.Fields.Item("idprogettorendiconto").Value)
         rrcd4.Fields.Item("AvereRendiconto").Value = rrcd4.Fields.Item("importoprelievi").Value * F_TassoRendiconto(ValutaIdeale.StringaValuta(rrcd4.Fields.Item("IdValuta").Value), rrcd4.Fields.Item("DataReport").Value, rrcd4.Fields.Item("idprogettorendiconto").Value)
@@ -232,6 +238,7 @@ Partial Friend Class TransfersInviaPR
 
             rrcd4.Fields.Item("DValuta").Value = rrcd4.Fields.Item("importodepositi").Value * 0
             rrcd4.Fields.Item("AValuta").Value = rrcd4.Fields.Item("importoprelievi").Value * 0
+            On Error GoTo Errore
 
             rrcd4.Fields.Item("Darerendiconto").Value = rrcd4.Fields.Item("importodepositi").Value * F_TassoRendiconto(ValutaIdeale.StringaValuta(rrcd4.Fields.Item("IdValuta").Value), rrcd4.Fields.Item("DataReport").Value, rrcd4.Fields.Item("idprogettorendiconto").Value)
             rrcd4.Fields.Item("AvereRendiconto").Value = rrcd4.Fields.Item("importoprelievi").Value * F_TassoRendiconto(ValutaIdeale.StringaValuta(rrcd4.Fields.Item("IdValuta").Value), rrcd4.Fields.Item("DataReport").Value, rrcd4.Fields.Item("idprogettorendiconto").Value)
@@ -304,6 +311,7 @@ Partial Friend Class TransfersInviaPR
 
         rrcd4.Fields.Item("DValuta").Value = rrcd4.Fields.Item("importodepositi").Value * 0
         rrcd4.Fields.Item("AValuta").Value = rrcd4.Fields.Item("importoprelievi").Value * 0
+        On Error GoTo Errore
 
         rrcd4.Fields.Item("Darerendiconto").Value = rrcd4.Fields.Item("importodepositi").Value * F_TassoRendiconto(ValutaIdeale.StringaValuta(rrcd4.Fields.Item("IdValuta").Value), rrcd4.Fields.Item("DataReport").Value, rrcd4.Fields.Item("idprogettorendiconto").Value)
         rrcd4.Fields.Item("AvereRendiconto").Value = rrcd4.Fields.Item("importoprelievi").Value * F_TassoRendiconto(ValutaIdeale.StringaValuta(rrcd4.Fields.Item("IdValuta").Value), rrcd4.Fields.Item("DataReport").Value, rrcd4.Fields.Item("idprogettorendiconto").Value)
@@ -370,6 +378,7 @@ Partial Friend Class TransfersInviaPR
 
         rrcd4.Fields.Item("DValuta").Value = rrcd4.Fields.Item("importodepositi").Value * 0
         rrcd4.Fields.Item("AValuta").Value = rrcd4.Fields.Item("importoprelievi").Value * 0
+        On Error GoTo Errore
 
         rrcd4.Fields.Item("Darerendiconto").Value = rrcd4.Fields.Item("importodepositi").Value * F_TassoRendiconto(ValutaIdeale.StringaValuta(rrcd4.Fields.Item("IdValuta").Value), rrcd4.Fields.Item("DataReport").Value, rrcd4.Fields.Item("idprogettorendiconto").Value)
         rrcd4.Fields.Item("AvereRendiconto").Value = rrcd4.Fields.Item("importoprelievi").Value * F_TassoRendiconto(ValutaIdeale.StringaValuta(rrcd4.Fields.Item("IdValuta").Value), rrcd4.Fields.Item("DataReport").Value, rrcd4.Fields.Item("idprogettorendiconto").Value)
@@ -379,6 +388,8 @@ Partial Friend Class TransfersInviaPR
         rrcd4.Update()
 
         rrcd4.Close()
+        cn.CommitTrans()
+        On Error Resume Next
 
         Me.Numerotransazione.Text = NumTrans
         P_AggiornaLoco(NumTrans, SedeTrans)
@@ -418,6 +429,14 @@ AggiornaCollegate:
         EseguiSqlComm("update partitadoppia set europrelievi = 0 where europrelievi is null")
         Exit Sub
         Resume AggiornaCollegate
- 
+Errore:
+        Dim ErrNumero As Integer = Err.Number
+        Dim ErrTesto As String = Err.Description
+        If rrcd4.State <> 0 Then
+            If rrcd4.EditMode <> 0 Then rrcd4.CancelUpdate()
+            rrcd4.Close()
+        End If
+        cn.RollbackTrans()
+        Err.Raise(ErrNumero, , ErrTesto)
     End Sub
 End Class

@@ -202,6 +202,7 @@ Partial Friend Class TransfersInviaPR
         End If
         ' With Check3 ticked the amounts are sign-inverted before saving, so the entry runs in the
         ' opposite direction.
+        On Error GoTo ErrSalva
         If Check3.CheckState = CheckState.Checked Then
             InvertiSegno()
         End If
@@ -209,6 +210,7 @@ Partial Friend Class TransfersInviaPR
         AggLgg_Trasf_HqToHq()
         Close_rrcd()
         Salva_Trasf_HqToHq()
+        On Error GoTo 0
 
 
         Numerotransazione.Text = CStr(0)
@@ -304,6 +306,13 @@ Partial Friend Class TransfersInviaPR
             Exit Sub
         End If
         Cursor = System.Windows.Forms.Cursors.Default
+        Exit Sub
+
+ErrSalva:
+        ' A failed posting keeps the entry on screen, with the signs as they were typed.
+        Cursor = System.Windows.Forms.Cursors.Default
+        If Check3.CheckState = CheckState.Checked Then InvertiSegno()
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
     End Sub
     Private Sub Command4_Click(eventSender As System.Object, eventArgs As System.EventArgs) Handles Command4.Click
         Me.Close()
