@@ -81,9 +81,9 @@ Partial Friend Class TransfersHQCambiaValutaIE
             Bankcharges.Text = "0,00"
         End If
         ' The rate is recomputed each time the charges field is left, whatever the charges hold.
-        ' Example: 250000 / 5000 gives 50,000000. When IsNt holds for the euro amount, the rate is
-        ' set to 1.
-        If Not IsNt(CambiatiInforEuro.Text) And IsNumeric(grossbirr.Text) Then
+        ' Example: 250000 / 5000 gives 50,000000. When IsNt holds for the euro amount, or it is
+        ' zero, the rate is set to 1.
+        If Not IsNt(CambiatiInforEuro.Text) And IsNumeric(grossbirr.Text) AndAlso CDbl(CambiatiInforEuro.Text) <> 0 Then
             xRate_C = Math.Round(grossbirr.Text / CambiatiInforEuro.Text, 6)
             ExchangeRate_C.Text = FormatNumber(xRate_C, 6)
         Else
