@@ -29,8 +29,8 @@ Partial Friend Class TransfersHQCambiaValutaIE
         ElseIf IsNothing.IsNt(grossbirr.Text) = True Then
             grossbirr.Focus()
             Exit Sub
-        ElseIf IsNothing.IsNt(CambiatiInforEuro.Text) = True Then
-            ' With no euro amount, the rate defaults to 1.
+        ElseIf IsNothing.IsNt(CambiatiInforEuro.Text) = True OrElse CDbl(CambiatiInforEuro.Text) = 0 Then
+            ' With no euro amount, or a zero one, the rate defaults to 1.
             ExchangeRate_C.Text = FormatNumber(1, 6)
         Else
             ' Rate is local amount over euro amount, rounded to 6 decimals. For example, 5500 /
