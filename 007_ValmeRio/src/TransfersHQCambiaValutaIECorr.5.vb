@@ -231,14 +231,17 @@ Partial Friend Class TransfersHQCambiaValutaIECorr
         ' its four columns. When none matches, a new row is added, so a correction reuses the row
         ' instead of duplicating it.
         sql = "select * from partitadoppiaCollegate"
-        sql = sql & vbCrLf & " where ("
-        sql = sql & vbCrLf & " numerotransazione = " & Numerotransazione_C.Text
-        sql = sql & vbCrLf & " or"
-        sql = sql & vbCrLf & " numerotransazione1 = " & Numerotransazione_C.Text
-        sql = sql & vbCrLf & " or"
-        sql = sql & vbCrLf & " numerotransazione2 = " & Numerotransazione_C.Text
-        sql = sql & vbCrLf & " or"
-        sql = sql & vbCrLf & " numerotransazione3 = " & Numerotransazione_C.Text
+        sql = sql & vbCrLf & " where (1 = 0"
+        If IsNt(Numerotransazione_C.Text) = False Then
+            sql = sql & vbCrLf & " or"
+            sql = sql & vbCrLf & " numerotransazione = " & Numerotransazione_C.Text
+            sql = sql & vbCrLf & " or"
+            sql = sql & vbCrLf & " numerotransazione1 = " & Numerotransazione_C.Text
+            sql = sql & vbCrLf & " or"
+            sql = sql & vbCrLf & " numerotransazione2 = " & Numerotransazione_C.Text
+            sql = sql & vbCrLf & " or"
+            sql = sql & vbCrLf & " numerotransazione3 = " & Numerotransazione_C.Text
+        End If
 
         If IsNt(NumeroTransazioneGcC.Text) = False Then
             sql = sql & vbCrLf & " or"
@@ -261,14 +264,16 @@ Partial Friend Class TransfersHQCambiaValutaIECorr
             sql = sql & vbCrLf & " numerotransazione3 = " & NumeroTransazioneGcS.Text
         End If
 
-        sql = sql & vbCrLf & " or"
-        sql = sql & vbCrLf & " numerotransazione = " & Numerotransazione_S.Text
-        sql = sql & vbCrLf & " or"
-        sql = sql & vbCrLf & " numerotransazione1 = " & Numerotransazione_S.Text
-        sql = sql & vbCrLf & " or"
-        sql = sql & vbCrLf & " numerotransazione2 = " & Numerotransazione_S.Text
-        sql = sql & vbCrLf & " or"
-        sql = sql & vbCrLf & " numerotransazione3 = " & Numerotransazione_S.Text
+        If IsNt(Numerotransazione_S.Text) = False Then
+            sql = sql & vbCrLf & " or"
+            sql = sql & vbCrLf & " numerotransazione = " & Numerotransazione_S.Text
+            sql = sql & vbCrLf & " or"
+            sql = sql & vbCrLf & " numerotransazione1 = " & Numerotransazione_S.Text
+            sql = sql & vbCrLf & " or"
+            sql = sql & vbCrLf & " numerotransazione2 = " & Numerotransazione_S.Text
+            sql = sql & vbCrLf & " or"
+            sql = sql & vbCrLf & " numerotransazione3 = " & Numerotransazione_S.Text
+        End If
 
         If IsNt(Sede_Passaggio) Then
             sql = sql & vbCrLf & " ) and idsede = " & Sede_Passaggio
