@@ -214,13 +214,13 @@ Partial Friend Class TransfersHQCambiaValutaIECorr
         SalvaRiga()
         SalvaRigaS()
         SalvaRigaOneri()
-        ' An exchange-difference posting is made only when a difference was entered. Otherwise any
-        ' postings under the difference transaction number are removed.
+        ' An exchange-difference posting is made only when a difference was entered. Otherwise the
+        ' exchange-difference postings under its transaction number are removed.
         If Not IsNt(DiffCambioCambiati.Text) Then
             Aggiorna_LggDiffCambi()
         Else
             If Not IsNt(Numerotransazione_D.Text) Then
-                EseguiSqlComm("delete from partitadoppia where idsede = " & Sede_Passaggio & " and numerotransazione =" & Numerotransazione_D.Text)
+                EseguiSqlComm("delete from partitadoppia where idsede = " & Sede_Passaggio & " and numerotransazione =" & Numerotransazione_D.Text & " and description = 'Differenze cambio'")
             End If
         End If
         Salvataggio_C() ' 'qui non va in 0hms è giusto così
