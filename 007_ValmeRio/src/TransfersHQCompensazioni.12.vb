@@ -345,7 +345,7 @@ Lbl_ErrorHandler:
     End Sub
 
     Private Sub NetTransferred_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles NetTransferred.Leave
-        If Not IsNothing.IsNt(AmountInCurrency.Text) And Not IsNothing.IsNt(NetTransferred.Text) Then
+        If Not IsNothing.IsNt(AmountInCurrency.Text) And Not IsNothing.IsNt(NetTransferred.Text) And IsNumeric(AmountInCurrency.Text) And IsNumeric(NetTransferred.Text) Then
             ' The rate is the foreign amount per unit of net amount, rounded to 6 places. For
             ' example, 1500 / 1000 gives 1.500000.
             ExchangeRate.Text = FormatNumber(System.Math.Round(CDbl(AmountInCurrency.Text) / CDbl(NetTransferred.Text), 6), 6)
