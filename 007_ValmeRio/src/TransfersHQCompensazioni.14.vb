@@ -141,7 +141,7 @@ Partial Friend Class TransfersHQCompensazioni
 
             ' A negative deposit is stored as a positive withdrawal. Both the currency and euro
             ' columns move, so -500 / -125.00 becomes 500 / 125.00 in the withdrawal columns.
-            If .Fields("importodepositi").Value < 0 Then
+            If .Fields("importodepositi").Value < 0 Or (C_ValutaC = 1001 And .Fields("eurodepositi").Value < 0) Then
                 .Fields("importoprelievi").Value = .Fields("importodepositi").Value * -1
                 .Fields("europrelievi").Value = .Fields("eurodepositi").Value * -1
                 .Fields("importodepositi").Value = 0
@@ -244,7 +244,7 @@ Partial Friend Class TransfersHQCompensazioni
             End If
             .Fields("importoprelievi").Value = 0
             .Fields("europrelievi").Value = 0
-            If .Fields("importodepositi").Value < 0 Then
+            If .Fields("importodepositi").Value < 0 Or (C_ValutaC = 1001 And .Fields("eurodepositi").Value < 0) Then
                 .Fields("Description").Value = Descrizione.Text
                 .Fields("importoprelievi").Value = .Fields("importodepositi").Value * -1
                 .Fields("europrelievi").Value = .Fields("eurodepositi").Value * -1
