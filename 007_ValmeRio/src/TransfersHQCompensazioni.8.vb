@@ -171,8 +171,8 @@ Partial Friend Class TransfersHQCompensazioni
             If Not IsNt(Id_Progetto) Then
                 On Error Resume Next
                 C_ProgettoRendiconto = Id_Progetto
-                C_ValutaSC = DataCombo1.Text
-                C_ValutaC = DataCombo1.Text
+                C_ValutaSC = DataCombo1.SelectedValue
+                C_ValutaC = DataCombo1.SelectedValue
                 Visualizza_G()
                 Numerotransazione_S.Text = ""
                 Numerotransazione_C.Text = ""

@@ -71,10 +71,9 @@ Partial Friend Class TransfersHQCompensazioniCorr
         If IsNothing.IsNt(VariabiliComuni.C_SedeCompetenza) = False Then C_SedeC = VariabiliComuni.C_SedeCompetenza
         If IsNothing.IsNt(VariabiliComuni.Id_Progetto) = False Then
             C_ProgettoRendiconto = VariabiliComuni.Id_Progetto
-            ' The currency text is converted to Double here. If that conversion fails, the
-            ' error is skipped and the field keeps its previous value.
-            C_ValutaSC = DataCombo1.Text
-            C_ValutaC = DataCombo1.Text
+            ' The currency ids are taken from the selected entry, not from its text.
+            C_ValutaSC = DataCombo1.SelectedValue
+            C_ValutaC = DataCombo1.SelectedValue
         Else
             C_ProgettoRendiconto = 0
             ' With no project set, the office is reset as well, overriding the value taken
