@@ -77,9 +77,10 @@ Partial Public Class TransfersProjToOng
         End If
         ' Without an exchange rate the receipt row is not written, and there is no message.
         If IsNt(ExchangeRate_C.Text) Then Exit Sub
-        ' The net currency received is gross minus charges, for example 1000 - 25 = 975. Both
-        ' boxes must hold numbers here, because CDbl raises an exception on text it cannot parse.
-        received.Text = CDbl(grossbirr.Text) + 0 - (CDbl(Bankcharges.Text) + 0)
+        ' The net currency received is gross minus charges, for example 1000 - 25 = 975. Empty
+        ' charges count as 0; otherwise both boxes must hold numbers here, because CDbl raises an
+        ' exception on text it cannot parse.
+        received.Text = CDbl(grossbirr.Text) + 0 - (If(IsNt(Bankcharges.Text), 0, CDbl(Bankcharges.Text)) + 0)
         ' The euro amount received is the net currency amount divided by the rate, rounded to 2
         ' places. For example, 975 / 1.5 gives 650.00. A rate of 0 gives infinity, which cannot
         ' convert to Decimal and raises OverflowException.
