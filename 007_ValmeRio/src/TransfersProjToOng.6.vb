@@ -241,13 +241,13 @@ Partial Public Class TransfersProjToOng
             Bankcharges.Text = "0,00"
         End If
         'ExchangeRate_C di testata
-        If Not IsNt(CambiatiInforEuro.Text) Then
+        If Not IsNt(CambiatiInforEuro.Text) AndAlso CDbl(CambiatiInforEuro.Text) <> 0 Then
             ' Same ratio as on Enter in CambiatiInforEuro, but rounded to six decimals, e.g. 50000
             ' / 980 = 51.020408. No error handler is active here, so grossbirr must hold a number.
             xRate_C = System.Math.Round(CDbl(CDbl(grossbirr.Text)) / CDbl(CDbl(CambiatiInforEuro.Text)), 6)
             ExchangeRate_C.Text = FormatNumber(xRate_C, 6)
         Else
-            ' With no euro amount the header rate falls back to 1 rather than dividing.
+            ' With no or a zero euro amount the header rate falls back to 1 rather than dividing.
             xRate_C = 1
             ExchangeRate_C.Text = FormatNumber(xRate_C, 6)
         End If

@@ -375,11 +375,11 @@ ErrHand:
 			grossbirr.Focus()
 			Exit Sub
 		End If
-		If IsNothing.IsNt(CambiatiInforEuro.Text) Then
+		If IsNothing.IsNt(CambiatiInforEuro.Text) OrElse CDbl(CambiatiInforEuro.Text) = 0 Then
 			ExchangeRate_C.Text = FormatNumber(1, 6)
 		Else
 			' The rate is the gross amount divided by the converted amount, rounded to 6 places.
-			' For example 1000 / 25 = 40.000000. With no converted amount the rate is 1.
+			' For example 1000 / 25 = 40.000000. With no or a zero converted amount the rate is 1.
 			ExchangeRate_C.Text = FormatNumber(Math.Round(grossbirr.Text / CambiatiInforEuro.Text, 6), 6)
 		End If
 		' An empty net amount is taken to equal the converted amount, which makes the difference
