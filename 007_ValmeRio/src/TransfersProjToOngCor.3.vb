@@ -45,7 +45,7 @@ Partial Class TransfersProjToOngCor
             ' The ratio is currency units per euro, e.g. 1000 / 25 = 40.000000.
             ExchangeRate.Text = FormatNumber(Math.Round(CDbl(AmountInCurrency.Text) / CDbl(NetTransferred.Text), 6), 6)
         Else
-            ExchangeRate_C.Text = FormatNumber(0, 6)
+            ExchangeRate.Text = FormatNumber(0, 6)
         End If
 
         TblInput = " SELECT "
@@ -293,7 +293,7 @@ Partial Class TransfersProjToOngCor
         If IsNothing.IsNt(AmountInCurrency.Text) = False And IsNothing.IsNt(NetTransferred.Text) = False Then
             ExchangeRate.Text = FormatNumber(Math.Round(CDbl(AmountInCurrency.Text) / CDbl(NetTransferred.Text), 6), 6)
         Else
-            ExchangeRate_C.Text = FormatNumber(0, 6)
+            ExchangeRate.Text = FormatNumber(0, 6)
         End If
 
         Call Close_rrcd()

@@ -35,7 +35,7 @@ Partial Class TransfersProjToOngCor
             Dim RapportoCambio As Double = AmountInCurrency.Text / NetTransferred.Text
             ExchangeRate.Text = FormatNumber(Math.Round(RapportoCambio, 6), 6)
         Else
-            ExchangeRate_C.Text = FormatNumber(0, 6)
+            ExchangeRate.Text = FormatNumber(0, 6)
         End If
 
 
@@ -271,7 +271,7 @@ Partial Class TransfersProjToOngCor
             Dim RapportoCambio As Double = AmountInCurrency.Text / NetTransferred.Text
             ExchangeRate.Text = FormatNumber(Math.Round(RapportoCambio, 6), 6)
         Else
-            ExchangeRate_C.Text = FormatNumber(0, 6)
+            ExchangeRate.Text = FormatNumber(0, 6)
         End If
         Close_rrcd()
 
