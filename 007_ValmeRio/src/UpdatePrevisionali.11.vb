@@ -142,6 +142,7 @@ Errore_Da_Gestire:
         On Error GoTo Errore_Da_Gestire
 
         Dim Giro As Double
+        Dim Fallito As Boolean
         Dim isovaluta As String, IsoValutaReport As String
         sql = "SELECT PP.IdProgettorendiconto, p.idvalutareport, DataTransazione, IdValuta" &
             " FROM partitadoppia PP Inner join progetti P on p.id= pp.idprogettorendiconto "
@@ -161,6 +162,7 @@ Errore_Da_Gestire:
             isovaluta = F_ValutaIso(ValutaReport)
             IsoValutaReport = F_ValutaIso(ValutaRendiconto)
             Giro = 1
+            Fallito = False
             ' When the reporting currency is euro, the entry currency's euro rate is used
             ' directly.
             If LCase(isovaluta) Like "euro" Then
@@ -221,10 +223,12 @@ Errore_Da_Gestire:
                             Giro = Giro / rrcd0!Tasso.Value
                         End If
                         rrcd0.Close()
+                    Else
+                        Giro = 1
                     End If
                 End If
             End If
-            If Not IsNt(Giro) Then
+            If Not IsNt(Giro) AndAlso Not Fallito Then
                 Dim Giro1 As Long
                 ' Six decimals are kept here, so Giro must stay below about 9.2e12 to fit a
                 ' Long. E.g. Giro 1.0857 gives 1085700, and 100 becomes 100 * 1000000 / 1085700
@@ -247,6 +251,8 @@ Errore_Da_Gestire:
         rrcd1.Close()
         Exit Sub
 Errore_Da_Gestire:
+        ' A failing group is left unconverted, and the loop goes on with the next one.
+        Fallito = True
         Resume Next
     End Sub
 
