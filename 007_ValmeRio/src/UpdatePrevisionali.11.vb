@@ -22,6 +22,7 @@ Partial Module UpdatePrevisionali
         ' entry the UPDATE then matches.
         sql = sql & vbCrLf & " GROUP BY PP.IdProgettorendiconto, p.idvalutareport, DataTransazione, IdValuta"
         rrcd1.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+        If rrcd1.State <> ADODB.ObjectStateEnum.adStateOpen Then Exit Sub
         While Not rrcd1.EOF
             Dim IdProgetto As Double = rrcd1!IdProgettorendiconto.Value
             Dim ValutaReport As Double = rrcd1!idvalutareport.Value
@@ -152,6 +153,7 @@ Errore_Da_Gestire:
         sql = sql & vbCrLf & " And Year(datatransazione) =" & Anno
         sql = sql & vbCrLf & " GROUP BY PP.IdProgettorendiconto, p.idvalutareport, DataTransazione, IdValuta"
         rrcd1.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+        If rrcd1.State <> ADODB.ObjectStateEnum.adStateOpen Then Exit Sub
         While Not rrcd1.EOF
             Dim IdProgetto As Double = rrcd1!IdProgettorendiconto.Value
             Dim ValutaReport As Double = rrcd1!idvalutareport.Value

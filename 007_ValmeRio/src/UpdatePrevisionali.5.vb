@@ -27,6 +27,7 @@ Partial Module UpdatePrevisionali
         ' A keyset cursor returns a usable RecordCount after MoveLast, and the progress step needs
         ' it. MoveFirst then goes back to the first project before the loop.
         rs.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+        If rs.State <> ADODB.ObjectStateEnum.adStateOpen Then Exit Sub
 
         Dim step1 As Double = 0
         Dim IntValoreProgressBar As Double = 0
