@@ -107,6 +107,7 @@ Partial Module UpdatePrevisionali
             sql = sql & vbCrLf & " (Anno =PrevisionaleAnno.anno-1)"
             sql = sql & vbCrLf & " and (idconto = PrevisionaleAnno.idconto)"
             sql = sql & vbCrLf & " and ( IdRisorsa = PrevisionaleAnno.IdRisorsa)"
+            sql = sql & vbCrLf & " and ( IdProposta = PrevisionaleAnno.IdProposta)"
             sql = sql & vbCrLf & " )"
             sql = sql & vbCrLf & " WHERE NOT  (Select "
             sql = sql & vbCrLf & " SUM(Precedente+Mese1+Mese2+ Mese3+ Mese4+ Mese5+ Mese6+ Mese7+ Mese8+ Mese9+ Mese10+ Mese11+ Mese12) As Pian "
@@ -115,6 +116,7 @@ Partial Module UpdatePrevisionali
             sql = sql & vbCrLf & " (Anno = PrevisionaleAnno.anno-1)"
             sql = sql & vbCrLf & " and (idconto = PrevisionaleAnno.idconto)"
             sql = sql & vbCrLf & " and ( IdRisorsa = PrevisionaleAnno.IdRisorsa)"
+            sql = sql & vbCrLf & " and ( IdProposta = PrevisionaleAnno.IdProposta)"
             sql = sql & vbCrLf & " ) IS NULL"
             sql = sql & vbCrLf & " AND ( IdRisorsa = 1) "
             sql = sql & vbCrLf & " and ANNO =" & Anno
@@ -139,6 +141,7 @@ Partial Module UpdatePrevisionali
             sql = sql & vbCrLf & " (Anno =PrevisionaleAnno.anno-1)"
             sql = sql & vbCrLf & " and (idconto = PrevisionaleAnno.idconto)"
             sql = sql & vbCrLf & " and ( IdRisorsa = PrevisionaleAnno.IdRisorsa)"
+            sql = sql & vbCrLf & " and ( IdProposta = PrevisionaleAnno.IdProposta)"
             sql = sql & vbCrLf & " )"
             sql = sql & vbCrLf & " WHERE NOT  (Select "
             sql = sql & vbCrLf & " SUM(Precedente+Mese1+Mese2+ Mese3+ Mese4+ Mese5+ Mese6+ Mese7+ Mese8+ Mese9+ Mese10+ Mese11+ Mese12) As Pian "
@@ -147,6 +150,7 @@ Partial Module UpdatePrevisionali
             sql = sql & vbCrLf & " (Anno = PrevisionaleAnno.anno-1)"
             sql = sql & vbCrLf & " and (idconto = PrevisionaleAnno.idconto)"
             sql = sql & vbCrLf & " and ( IdRisorsa = PrevisionaleAnno.IdRisorsa)"
+            sql = sql & vbCrLf & " and ( IdProposta = PrevisionaleAnno.IdProposta)"
             sql = sql & vbCrLf & " ) IS NULL"
             sql = sql & vbCrLf & " AND ( IdRisorsa = 1) "
             sql = sql & vbCrLf & " and ANNO =" & Anno
@@ -154,6 +158,8 @@ Partial Module UpdatePrevisionali
             sql = sql & vbCrLf & " and NOT EXISTS (Select  idsedecompetenza   from Previsionaleanno pp"
             sql = sql & vbCrLf & "                where idconto = previsionaleanno.idconto  "
             sql = sql & vbCrLf & "                AND Anno = previsionaleanno.Anno "
+            sql = sql & vbCrLf & "                AND IdProposta = previsionaleanno.IdProposta "
+            sql = sql & vbCrLf & "                AND IdRisorsa = previsionaleanno.IdRisorsa "
             sql = sql & vbCrLf & "                AND IdSedecompetenza > 1  "
             sql = sql & vbCrLf & "                  ) "
             sql = sql & vbCrLf & " and IdProposta=" & C_progetto
