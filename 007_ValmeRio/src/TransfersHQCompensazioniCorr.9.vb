@@ -375,7 +375,7 @@ Partial Friend Class TransfersHQCompensazioniCorr
                                 ' 1500 / 1200 gives 1.250000.
                                 ExchangeRate.Text = FormatNumber(System.Math.Round(AmountInCurrency.Text / NetTransferred.Text, 6), 6)
                             Else
-                                ExchangeRate_C.Text = FormatNumber(0, 6)
+                                ExchangeRate.Text = FormatNumber(0, 6)
 
                             End If
                             DCBanca1.Focus()
