@@ -286,9 +286,9 @@ Partial Friend Class TransferhqToHq
         C_ContoSpese_C = CDbl(DcSpese.SelectedValue)
         DcSpese.Text = DcSpese.GetItemText(DcSpese.SelectedItem)
 
-        ' The displayed text is replaced by the account name read from conti by id.
+        ' The displayed text is replaced by the account name and report code read from conti by id.
         If Not IsNt(C_ContoSpese_C) Then
-            DcSpese.Text = CaricaValore("conti", "nomeconto", "idconto", C_ContoSpese_C)
+            DcSpese.Text = CaricaValore("conti", "nomeconto + ' ' + ContoReport", "idconto", C_ContoSpese_C)
         End If
 
         If Not IsNt(C_ContoSpese_C) Then
@@ -313,7 +313,7 @@ Partial Friend Class TransferhqToHq
 
             On Error Resume Next
             If Not IsNt(C_ContoSpese_C) Then
-                DcSpese.Text = CaricaValore("conti", "nomeconto", "idconto", C_ContoSpese_C)
+                DcSpese.Text = CaricaValore("conti", "nomeconto + ' ' + ContoReport", "idconto", C_ContoSpese_C)
                 Command1.Enabled = True
                 Command1.Focus()
             End If
@@ -383,14 +383,14 @@ Partial Friend Class TransferhqToHq
             CaricaCB(DcSpese, TblInput, "NomeConto", "idconto")
 
             On Error Resume Next
-            DcSpese.Text = CaricaValore("conti", "nomeconto", "idconto", C_ContoSpese_C)
+            DcSpese.Text = CaricaValore("conti", "nomeconto + ' ' + ContoReport", "idconto", C_ContoSpese_C)
 
         End If
 
         If eventArgs.Shift And eventArgs.KeyCode = System.Windows.Forms.Keys.R Then
             Carica_Conti_C()
             If Not IsNt(C_ContoSpese_C) Then
-                DcSpese.Text = CaricaValore("conti", "nomeconto", "idconto", C_ContoSpese_C)
+                DcSpese.Text = CaricaValore("conti", "nomeconto + ' ' + ContoReport", "idconto", C_ContoSpese_C)
             End If
             Exit Sub
         End If

@@ -399,14 +399,14 @@ tita: sql = sql & vbCrLf & " titolobreve like '%" & Controlla_Likestringa((DcPro
 			CaricaCB(DcSpese, TblInput, "nomeconto", "idconto")
 			On Error Resume Next
 			
-			If Not IsNt(C_ContoSpese_C) Then DcSpese.Text = CaricaValore("conti", "nomeconto", "idconto", C_ContoSpese_C)
+			If Not IsNt(C_ContoSpese_C) Then DcSpese.Text = CaricaValore("conti", "nomeconto + ' ' + ContoReport", "idconto", C_ContoSpese_C)
 			
 		End If
 		If eventArgs.Shift And eventArgs.KeyCode = System.Windows.Forms.Keys.R Then
 			
 			Carica_Conti_C()
 			
-			If Not IsNt(C_ContoSpese_C) Then DcSpese.Text = CaricaValore("conti", "nomeconto", "idconto", C_ContoSpese_C)
+			If Not IsNt(C_ContoSpese_C) Then DcSpese.Text = CaricaValore("conti", "nomeconto + ' ' + ContoReport", "idconto", C_ContoSpese_C)
 			
 		End If
 		

@@ -140,7 +140,7 @@ Partial Friend Class Transferhq_IE
 			If Not IsNothing.IsNt(Numerotransazione.Text) And Not IsNothing.IsNt(Sede_Passaggio) Then Command2.Enabled = True
 			
 			If Not IsNothing.IsNt(C_ContoDiffC) Then DcDCambio.Text = CaricaValore("conti", "nomeconto", "idconto", C_ContoDiffC)
-			If Not IsNothing.IsNt(C_ContoSpese_C) Then DcSpese.Text = CaricaValore("conti", "nomeconto", "idconto", C_ContoSpese_C)
+			If Not IsNothing.IsNt(C_ContoSpese_C) Then DcSpese.Text = CaricaValore("conti", "nomeconto + ' ' + ContoReport", "idconto", C_ContoSpese_C)
 			If Not IsNothing.IsNt(C_ContoBanca_C) Then
 				Dim DCBanca As System.Windows.Forms.ComboBox
 				DCBanca = DCBanca1
