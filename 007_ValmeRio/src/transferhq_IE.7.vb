@@ -54,7 +54,7 @@ Partial Friend Class Transferhq_IE
 			
 			If Not IsNothing.IsNt(r_id_tras.Fields("IDContoDC").Value) Then
 				C_ContoDiffC = r_id_tras.Fields("IDContoDC").Value
-				DcDCambio.Text = CaricaValore("conti", "nomeconto", "idconto", C_ContoDiffC)
+				DcDCambio.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_ContoDiffC)
 			End If
 			
 			' C_SedeAmm keeps its earlier value when IdSedeAmm is null.
@@ -139,7 +139,7 @@ Partial Friend Class Transferhq_IE
 			Me.Cursor = System.Windows.Forms.Cursors.Default
 			If Not IsNothing.IsNt(Numerotransazione.Text) And Not IsNothing.IsNt(Sede_Passaggio) Then Command2.Enabled = True
 			
-			If Not IsNothing.IsNt(C_ContoDiffC) Then DcDCambio.Text = CaricaValore("conti", "nomeconto", "idconto", C_ContoDiffC)
+			If Not IsNothing.IsNt(C_ContoDiffC) Then DcDCambio.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_ContoDiffC)
 			If Not IsNothing.IsNt(C_ContoSpese_C) Then DcSpese.Text = CaricaValore("conti", "nomeconto + ' ' + ContoReport", "idconto", C_ContoSpese_C)
 			If Not IsNothing.IsNt(C_ContoBanca_C) Then
 				Dim DCBanca As System.Windows.Forms.ComboBox
