@@ -48,7 +48,7 @@ Partial Friend Class TransfersHQCambiaValutaIECorr
             Exit Sub
         End If
         If IsNothing.IsNt(Sede_Passaggio) = True Then
-            Sede_Passaggio = Sede_Passaggio
+            Sede_Passaggio = Id_SedeGlobale
         End If
         If IsNothing.IsNt(ExchangeRate_C.Text) Then
             Exit Sub
@@ -151,7 +151,7 @@ Partial Friend Class TransfersHQCambiaValutaIECorr
             Exit Sub
         End If
         If IsNothing.IsNt(Sede_Passaggio) = True Then
-            Sede_Passaggio = Sede_Passaggio
+            Sede_Passaggio = Id_SedeGlobale
         End If
         If IsNothing.IsNt(Bankcharges.Text) Then
             Exit Sub
@@ -255,7 +255,7 @@ Err:
         If IsNothing.IsNt(Numerotransazione_S.Text) Then
             Exit Sub
         End If
-        ' Unlike the other two rows, this one falls back to the global site when no site is set.
+        ' Like the other two rows, this one falls back to the global site when no site is set.
         If IsNothing.IsNt(Sede_Passaggio) = True Then
             Sede_Passaggio = Id_SedeGlobale
         End If
