@@ -124,8 +124,8 @@ Partial Friend Class TransfersHQCambiaValutaIE
 
         If (IsNothing.IsNt(Id_Progetto)) = False Then
             C_ProgettoRendiconto = Id_Progetto
-            C_ValutaSC = DataCombo1.Text
-            C_ValutaC = DataCombo1.Text
+            C_ValutaSC = DataCombo1.SelectedValue
+            C_ValutaC = DataCombo1.SelectedValue
 
             Call Visualizza_G()
 
@@ -279,8 +279,8 @@ Partial Friend Class TransfersHQCambiaValutaIE
             If IsNothing.IsNt(Id_Progetto) = False Then
                 On Error Resume Next
                 C_ProgettoRendiconto = Id_Progetto
-                C_ValutaSC = DataCombo1.Text
-                C_ValutaC = DataCombo1.Text
+                C_ValutaSC = DataCombo1.SelectedValue
+                C_ValutaC = DataCombo1.SelectedValue
 
 
                 Call Visualizza_G()

@@ -92,8 +92,8 @@ Partial Friend Class TransfersHQCambiaValutaIECorr
         End If
         If IsNothing.IsNt(Id_Progetto) = False Then
             C_ProgettoRendiconto = Id_Progetto
-            C_ValutaSC = DataCombo1.Text
-            C_ValutaC = DataCombo1.Text
+            C_ValutaSC = DataCombo1.SelectedValue
+            C_ValutaC = DataCombo1.SelectedValue
         Else
             C_ProgettoRendiconto = 0
             C_SedeC = 0

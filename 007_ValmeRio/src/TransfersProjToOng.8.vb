@@ -42,8 +42,8 @@ Partial Public Class TransfersProjToOng
 
         If IsNothing.IsNt(Id_Progetto) = False Then
             C_ProgettoRendiconto = Id_Progetto
-            C_ValutaSC = DataCombo1.Text
-            C_ValutaC = DataCombo1.Text
+            C_ValutaSC = DataCombo1.SelectedValue
+            C_ValutaC = DataCombo1.SelectedValue
             Call Visualizza_G()
         Else
             C_ProgettoRendiconto = 0
@@ -160,8 +160,8 @@ Partial Public Class TransfersProjToOng
         ElseIf IsNothing.IsNt(Id_Progetto) = False Then
             On Error Resume Next
             C_ProgettoRendiconto = Id_Progetto
-            C_ValutaSC = DataCombo1.Text
-            C_ValutaC = DataCombo1.Text
+            C_ValutaSC = DataCombo1.SelectedValue
+            C_ValutaC = DataCombo1.SelectedValue
             Call Visualizza_G()
             salvataggio_pn = False
             Numerotransazione_S.Text = ""
