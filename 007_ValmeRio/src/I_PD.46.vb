@@ -119,7 +119,7 @@ Partial Friend Class I_PD
 			' closed at the line with "not conti.idmastro>4)".
 			sql = sql & vbCrLf & " (conti.idmastro = 4"
 		Else
-			sql = sql & vbCrLf & " gruppicoge.budgetitem like '050.030%'"
+			sql = sql & vbCrLf & " (gruppicoge.budgetitem like '050.030%'"
 			
 		End If
 		
