@@ -241,9 +241,9 @@ Module VariabiliComuni
     Public ScadenziarioTemp As Boolean
     Public Sede_Passaggio As Double = 0
     ''' <summary>
-    ''' sql is the shared buffer that TrasformaSede fills before each EseguiSqlComm call. Any
-    ''' routine run between building and executing a statement that also writes sql would replace
-    ''' the text.
+    ''' sql is the shared buffer that TrasformaSede fills before each update it runs on cn, all in
+    ''' one transaction. Any routine run between building and executing a statement that also
+    ''' writes sql would replace the text.
     ''' </summary>
     Public sql As String = ""
     Public sql1 As String = ""
