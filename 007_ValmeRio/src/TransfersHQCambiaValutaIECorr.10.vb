@@ -341,9 +341,9 @@ Partial Friend Class TransfersHQCambiaValutaIECorr
         ' entered, e.g. 1,500.00 gross - 25.00 charges = 1,475.00.
         received.Text = FormatNumber(CDbl(Grossbirr.Text) - CDbl(Bankcharges.Text), 2)
 
-        If IsNothing.IsNt(CambiatiInforEuro.Text) = False Then
-            ' Rate is gross over the amount exchanged, e.g. 1,500 / 1,200 = 1.250000; with no
-            ' exchanged amount it falls back to 1.
+        If IsNothing.IsNt(CambiatiInforEuro.Text) = False AndAlso CDbl(CambiatiInforEuro.Text) <> 0 Then
+            ' Rate is gross over the amount exchanged, e.g. 1,500 / 1,200 = 1.250000; with no or a
+            ' zero exchanged amount it falls back to 1.
             ExchangeRate_C.Text = FormatNumber(CDbl(Grossbirr.Text) / CDbl(CambiatiInforEuro.Text), 6)
         Else
             ExchangeRate_C.Text = FormatNumber(1, 6)

@@ -23,9 +23,9 @@ Partial Friend Class TransfersHQCambiaValutaIECorr
 			Exit Sub
 		End If
 		' The rate is the gross amount divided by the exchanged euro amount, rounded to 6 places;
-		' for example 1000 / 50 gives 20.000000. When no euro amount is entered, the rate is shown
-		' as 1.
-		If IsNothing.IsNt(CambiatiInforEuro.Text) Then
+		' for example 1000 / 50 gives 20.000000. When no euro amount is entered, or a zero one, the
+		' rate is shown as 1.
+		If IsNothing.IsNt(CambiatiInforEuro.Text) OrElse CDbl(CambiatiInforEuro.Text) = 0 Then
 			ExchangeRate_C.Text = FormatNumber(1, 6, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
 		Else
 			ExchangeRate_C.Text = FormatNumber(System.Math.Round(CDbl(Grossbirr.Text) / CDbl(CambiatiInforEuro.Text), 6), 6, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)

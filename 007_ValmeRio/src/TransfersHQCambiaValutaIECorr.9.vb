@@ -52,10 +52,10 @@ Partial Friend Class TransfersHQCambiaValutaIECorr
         If Not IsNumeric(NetTransferred.Text) Then
             NetTransferred.Text = "0,00"
         End If
-        If Not IsNt(CambiatiInforEuro.Text) Then
+        If Not IsNt(CambiatiInforEuro.Text) AndAlso CDbl(CambiatiInforEuro.Text) <> 0 Then
             ' The rate is Grossbirr divided by CambiatiInforEuro, rounded to 6 places. For
-            ' example, 55000,00 / 1000,00 gives 55,000000. An empty CambiatiInforEuro gives a rate
-            ' of 1.
+            ' example, 55000,00 / 1000,00 gives 55,000000. An empty or zero CambiatiInforEuro
+            ' gives a rate of 1.
             xRate_C = CDec(System.Math.Round(CDbl(Grossbirr.Text) / CDbl(CambiatiInforEuro.Text), 6))
             ExchangeRate_C.Text = FormatNumber(xRate_C, 6)
         Else

@@ -370,9 +370,9 @@ Lbl_ErrorHandler:
         ' 987,50. Non-numeric inputs count as 0,00.
         received.Text = FormatNumber(CDbl(Grossbirr.Text) - CDbl(Bankcharges.Text), 2)
 
-        If Not IsNothing.IsNt(CambiatiInforEuro.Text) Then
+        If Not IsNothing.IsNt(CambiatiInforEuro.Text) AndAlso CDbl(CambiatiInforEuro.Text) <> 0 Then
             ' The rate is gross per exchanged amount. For example, 5500 / 100 gives 55.000000.
-            ' With nothing exchanged it stays at 1.
+            ' With nothing or zero exchanged it stays at 1.
             ExchangeRate_C.Text = FormatNumber(CDbl(Grossbirr.Text) / CDbl(CambiatiInforEuro.Text), 6)
         Else
             ExchangeRate_C.Text = FormatNumber(1, 6)

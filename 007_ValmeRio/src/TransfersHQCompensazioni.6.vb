@@ -93,9 +93,9 @@ Partial Friend Class TransfersHQCompensazioni
             Bankcharges.Text = "0,00"
         End If
 
-        If IsNumeric(CambiatiInforEuro.Text) And IsNumeric(Grossbirr.Text) Then
+        If IsNumeric(CambiatiInforEuro.Text) And IsNumeric(Grossbirr.Text) AndAlso CDbl(CambiatiInforEuro.Text) <> 0 Then
             ' Rate is gross over converted, rounded to 6 places: 1000 / 25 gives 40.000000. Both
-            ' fields must hold numbers here.
+            ' fields must hold numbers here, and a zero converted amount gives the rate 1.
             xRate_C = Math.Round(CDbl(Grossbirr.Text) / CDbl(CambiatiInforEuro.Text), 6)
             ExchangeRate_C.Text = FormatNumber(xRate_C, 6)
         Else

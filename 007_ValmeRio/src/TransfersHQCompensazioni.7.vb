@@ -525,8 +525,8 @@ uscita:
 
 
         ' Rate = gross / euro amount, rounded to 6 digits. For example, 10000 / 250 gives
-        ' 40,000000. With no euro amount the rate is 1.
-        If IsNt(CambiatiInforEuro.Text) Then
+        ' 40,000000. With no or a zero euro amount the rate is 1.
+        If IsNt(CambiatiInforEuro.Text) OrElse CDbl(CambiatiInforEuro.Text) = 0 Then
             ExchangeRate_C.Text = FormatNumber(1, 6)
         Else
             ExchangeRate_C.Text = FormatNumber(System.Math.Round(CDbl(Grossbirr.Text) / CDbl(CambiatiInforEuro.Text), 6), 6)

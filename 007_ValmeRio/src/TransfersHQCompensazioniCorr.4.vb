@@ -567,8 +567,8 @@ ErrH:
         End If
         
         
-        ' With no converted amount, the rate defaults to 1.
-        If IsNt(CambiatiInforEuro.Text) Then
+        ' With no or a zero converted amount, the rate defaults to 1.
+        If IsNt(CambiatiInforEuro.Text) OrElse CDbl(CambiatiInforEuro.Text) = 0 Then
             ExchangeRate_C.Text = FormatNumber(1, 6)
             
             

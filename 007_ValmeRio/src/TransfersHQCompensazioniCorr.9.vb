@@ -424,10 +424,10 @@ Partial Friend Class TransfersHQCompensazioniCorr
         ' numeric first.
         received.Text = FormatNumber(grossbirr.Text - Bankcharges.Text, 2)
 
-        If Not (IsNt(CambiatiInforEuro.Text)) Then
+        If Not (IsNt(CambiatiInforEuro.Text)) AndAlso CDbl(CambiatiInforEuro.Text) <> 0 Then
             Dim ValoreCambio As Double
             ' This rate divides the gross amount by the exchanged amount, e.g. 26000 / 1000 gives
-            ' 26.000000. An empty exchanged amount shows a rate of 1.
+            ' 26.000000. An empty or zero exchanged amount shows a rate of 1.
             ValoreCambio = grossbirr.Text / CambiatiInforEuro.Text
             ExchangeRate_C.Text = FormatNumber(ValoreCambio, 6)
         Else
