@@ -254,7 +254,7 @@ Partial Friend Class TransfersHQCompensazioniCorr
     Private Sub ComboSedeAmm_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles ComboSedeAmm.KeyPress
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
         If KeyAscii = 13 Or KeyAscii = 9 Then
-            If IsNothing.IsNt(C_SedeAmm) Then
+            If Not IsNothing.IsNt(C_SedeAmm) Then
                 ComboSedeAmm.Text = CaricaValore("elencosedi", "città", "idsede", C_SedeAmm)
             End If
             Visualizza()
