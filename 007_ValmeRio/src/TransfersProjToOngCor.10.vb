@@ -50,11 +50,11 @@ while0:
                     Sede_PassaggioT = Id_SedeGlobale
                 End If
             Else
-                ' An existing number is reused, and its old lines are deleted first. Saving again
-                ' therefore replaces the pair instead of adding a second one.
+                ' An existing number is reused, and its old exchange-difference lines are deleted
+                ' first. Saving again therefore replaces the pair instead of adding a second one.
                 Numerotransazione_DP = CDbl(Numerotransazione_D.Text)
                 Sede_PassaggioT = Sede_Passaggio
-                sql = "delete from partitadoppia where numerotransazione = " & Numerotransazione_DP & " and idsede = " & Sede_PassaggioT
+                sql = "delete from partitadoppia where numerotransazione = " & Numerotransazione_DP & " and idsede = " & Sede_PassaggioT & " and description = 'Differenze cambio'"
                 cn.Execute(sql)
             End If
             ' Numbering is repeated until a number is obtained, because both lines need it.
