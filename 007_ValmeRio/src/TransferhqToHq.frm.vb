@@ -596,11 +596,11 @@ Partial Class TransferhqToHq
             grossbirr.Text = FormatNumber(grossbirr.Text, 2)
         End If
 
-        If IsNumeric(NetTransferred.Text) = False Then
+        If IsNumeric(NetTransferred.Text) = False And IsNt(NetTransferred.Text) = False Then
             NetTransferred.Text = "0,00"
         End If
 
-        If IsNt(NetTransferred.Text) = False Then
+        If IsNt(NetTransferred.Text) = False AndAlso CDbl(NetTransferred.Text) <> 0 Then
 
             ' The rate is gross divided by net, rounded to 6 places. For example, 1.500,00 / 45,00
             ' gives 33,333333.
@@ -609,7 +609,7 @@ Partial Class TransferhqToHq
 
 
         Else
-            ' With no net amount, the rate defaults to 1.
+            ' With no net amount, or a zero one, the rate defaults to 1.
             xRate_C = 1
             ExchangeRate.Text = FormatNumber(xRate_C, 6)
 
