@@ -223,7 +223,7 @@ errore:
         Dim KeyAscii As Short = Asc(e.KeyChar)
         If KeyAscii = 13 Or KeyAscii = 9 Then
             e.Handled = True
-            If IsNt(C_SedeAmm) Then ComboSedeAmm.Text = CaricaValore("elencosedi", "città", "idsede", C_SedeAmm)
+            If Not IsNt(C_SedeAmm) Then ComboSedeAmm.Text = CaricaValore("elencosedi", "città", "idsede", C_SedeAmm)
             Visualizza()
             DataCombo1.Focus()
         End If
