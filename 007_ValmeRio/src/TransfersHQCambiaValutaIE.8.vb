@@ -29,8 +29,8 @@ Partial Friend Class TransfersHQCambiaValutaIE
         ElseIf IsNothing.IsNt(grossbirr.Text) = True Then
             grossbirr.Focus()
             Exit Sub
-        ElseIf IsNothing.IsNt(CambiatiInforEuro.Text) = True Then
-            ' With no euro amount, the rate defaults to 1.
+        ElseIf IsNothing.IsNt(CambiatiInforEuro.Text) = True OrElse CDbl(CambiatiInforEuro.Text) = 0 Then
+            ' With no euro amount, or a zero one, the rate defaults to 1.
             ExchangeRate_C.Text = FormatNumber(1, 6)
         Else
             ' Rate is local amount over euro amount, rounded to 6 decimals. For example, 5500 /
@@ -44,7 +44,7 @@ Partial Friend Class TransfersHQCambiaValutaIE
             NetTransferred.Text = CambiatiInforEuro.Text
         End If
 
-        If IsNothing.IsNt(NetTransferred.Text) = False Then
+        If IsNothing.IsNt(NetTransferred.Text) = False And IsNothing.IsNt(CambiatiInforEuro.Text) = False Then
             ' Difference is net transferred minus euro exchanged. For example, 102.50 - 100 gives
             ' 2.50.
             DiffCambioCambiati.Text = FormatNumber(CDbl(NetTransferred.Text) + 0 - (CDbl(CambiatiInforEuro.Text) + 0), 2)
@@ -124,8 +124,8 @@ Partial Friend Class TransfersHQCambiaValutaIE
 
         If (IsNothing.IsNt(Id_Progetto)) = False Then
             C_ProgettoRendiconto = Id_Progetto
-            C_ValutaSC = DataCombo1.Text
-            C_ValutaC = DataCombo1.Text
+            C_ValutaSC = DataCombo1.SelectedValue
+            C_ValutaC = DataCombo1.SelectedValue
 
             Call Visualizza_G()
 
@@ -279,8 +279,8 @@ Partial Friend Class TransfersHQCambiaValutaIE
             If IsNothing.IsNt(Id_Progetto) = False Then
                 On Error Resume Next
                 C_ProgettoRendiconto = Id_Progetto
-                C_ValutaSC = DataCombo1.Text
-                C_ValutaC = DataCombo1.Text
+                C_ValutaSC = DataCombo1.SelectedValue
+                C_ValutaC = DataCombo1.SelectedValue
 
 
                 Call Visualizza_G()

@@ -23,9 +23,9 @@ Partial Friend Class TransfersHQCambiaValutaIECorr
 			Exit Sub
 		End If
 		' The rate is the gross amount divided by the exchanged euro amount, rounded to 6 places;
-		' for example 1000 / 50 gives 20.000000. When no euro amount is entered, the rate is shown
-		' as 1.
-		If IsNothing.IsNt(CambiatiInforEuro.Text) Then
+		' for example 1000 / 50 gives 20.000000. When no euro amount is entered, or a zero one, the
+		' rate is shown as 1.
+		If IsNothing.IsNt(CambiatiInforEuro.Text) OrElse CDbl(CambiatiInforEuro.Text) = 0 Then
 			ExchangeRate_C.Text = FormatNumber(1, 6, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
 		Else
 			ExchangeRate_C.Text = FormatNumber(System.Math.Round(CDbl(Grossbirr.Text) / CDbl(CambiatiInforEuro.Text), 6), 6, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
@@ -38,7 +38,7 @@ Partial Friend Class TransfersHQCambiaValutaIECorr
 		If IsNothing.IsNt(NetTransferred.Text) = False Then
 			' The difference is the net transferred minus the exchanged amount, to 2 places; for
 			' example 52.30 - 50 gives 2.30.
-			DiffCambioCambiati.Text = FormatNumber((CDbl(NetTransferred.Text) + 0) - (CDbl(CambiatiInforEuro.Text) + 0), 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
+			DiffCambioCambiati.Text = FormatNumber((CDbl(NetTransferred.Text) + 0) - (If(IsNothing.IsNt(CambiatiInforEuro.Text), 0, CDbl(CambiatiInforEuro.Text)) + 0), 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
 		Else
 			DiffCambioCambiati.Text = FormatNumber(0, 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
 		End If
@@ -55,7 +55,7 @@ Partial Friend Class TransfersHQCambiaValutaIECorr
 		If KeyAscii = 13 Or KeyAscii = 9 Then
 			eventArgs.Handled = True
 			
-			If IsNumeric(DiffCambioCambiati.Text) Then
+			If IsNumeric(DiffCambioCambiati.Text) Or IsNothing.IsNt(DiffCambioCambiati.Text) Then
 				If IsNothing.IsNt(DiffCambioCambiati.Text) Then
 					DiffCambioCambiati.Text = FormatNumber(0, 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
 				Else
@@ -92,8 +92,8 @@ Partial Friend Class TransfersHQCambiaValutaIECorr
         End If
         If IsNothing.IsNt(Id_Progetto) = False Then
             C_ProgettoRendiconto = Id_Progetto
-            C_ValutaSC = DataCombo1.Text
-            C_ValutaC = DataCombo1.Text
+            C_ValutaSC = DataCombo1.SelectedValue
+            C_ValutaC = DataCombo1.SelectedValue
         Else
             C_ProgettoRendiconto = 0
             C_SedeC = 0

@@ -345,12 +345,12 @@ Lbl_ErrorHandler:
     End Sub
 
     Private Sub NetTransferred_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles NetTransferred.Leave
-        If Not IsNothing.IsNt(AmountInCurrency.Text) And Not IsNothing.IsNt(NetTransferred.Text) Then
+        If Not IsNothing.IsNt(AmountInCurrency.Text) And Not IsNothing.IsNt(NetTransferred.Text) And IsNumeric(AmountInCurrency.Text) And IsNumeric(NetTransferred.Text) Then
             ' The rate is the foreign amount per unit of net amount, rounded to 6 places. For
             ' example, 1500 / 1000 gives 1.500000.
             ExchangeRate.Text = FormatNumber(System.Math.Round(CDbl(AmountInCurrency.Text) / CDbl(NetTransferred.Text), 6), 6)
         Else
-            ExchangeRate_C.Text = FormatNumber(1, 6)
+            ExchangeRate.Text = FormatNumber(1, 6)
 
         End If
 
@@ -370,9 +370,9 @@ Lbl_ErrorHandler:
         ' 987,50. Non-numeric inputs count as 0,00.
         received.Text = FormatNumber(CDbl(Grossbirr.Text) - CDbl(Bankcharges.Text), 2)
 
-        If Not IsNothing.IsNt(CambiatiInforEuro.Text) Then
+        If Not IsNothing.IsNt(CambiatiInforEuro.Text) AndAlso CDbl(CambiatiInforEuro.Text) <> 0 Then
             ' The rate is gross per exchanged amount. For example, 5500 / 100 gives 55.000000.
-            ' With nothing exchanged it stays at 1.
+            ' With nothing or zero exchanged it stays at 1.
             ExchangeRate_C.Text = FormatNumber(CDbl(Grossbirr.Text) / CDbl(CambiatiInforEuro.Text), 6)
         Else
             ExchangeRate_C.Text = FormatNumber(1, 6)
@@ -417,8 +417,8 @@ Lbl_ErrorHandler:
     End Sub
 
     Private Sub Received_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles received.Leave
-        ' Leaving the field always leaves a 2-place number, and a blank becomes 0.
-        If Not IsNothing.IsNt(received.Text) Then
+        ' Leaving the field always leaves a 2-place number, and a blank or non-numeric entry becomes 0.
+        If Not IsNothing.IsNt(received.Text) And IsNumeric(received.Text) Then
             received.Text = FormatNumber(received.Text, 2)
         Else
             received.Text = FormatNumber(0, 2)

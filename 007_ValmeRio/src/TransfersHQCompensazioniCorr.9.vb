@@ -375,7 +375,7 @@ Partial Friend Class TransfersHQCompensazioniCorr
                                 ' 1500 / 1200 gives 1.250000.
                                 ExchangeRate.Text = FormatNumber(System.Math.Round(AmountInCurrency.Text / NetTransferred.Text, 6), 6)
                             Else
-                                ExchangeRate_C.Text = FormatNumber(0, 6)
+                                ExchangeRate.Text = FormatNumber(0, 6)
 
                             End If
                             DCBanca1.Focus()
@@ -398,10 +398,10 @@ Partial Friend Class TransfersHQCompensazioniCorr
     Private Sub NetTransferred_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles NetTransferred.Leave
 
         ' The rate is recomputed on leave as well, so focus moved away by mouse still updates it.
-        If Not (IsNt(AmountInCurrency.Text)) And Not (IsNt(NetTransferred.Text)) Then
+        If Not (IsNt(AmountInCurrency.Text)) And Not (IsNt(NetTransferred.Text)) And IsNumeric(AmountInCurrency.Text) And IsNumeric(NetTransferred.Text) Then
             ExchangeRate.Text = FormatNumber(System.Math.Round(AmountInCurrency.Text / NetTransferred.Text, 6), 6)
         Else
-            ExchangeRate_C.Text = FormatNumber(0, 6)
+            ExchangeRate.Text = FormatNumber(0, 6)
 
         End If
     End Sub
@@ -424,10 +424,10 @@ Partial Friend Class TransfersHQCompensazioniCorr
         ' numeric first.
         received.Text = FormatNumber(grossbirr.Text - Bankcharges.Text, 2)
 
-        If Not (IsNt(CambiatiInforEuro.Text)) Then
+        If Not (IsNt(CambiatiInforEuro.Text)) AndAlso CDbl(CambiatiInforEuro.Text) <> 0 Then
             Dim ValoreCambio As Double
             ' This rate divides the gross amount by the exchanged amount, e.g. 26000 / 1000 gives
-            ' 26.000000. An empty exchanged amount shows a rate of 1.
+            ' 26.000000. An empty or zero exchanged amount shows a rate of 1.
             ValoreCambio = grossbirr.Text / CambiatiInforEuro.Text
             ExchangeRate_C.Text = FormatNumber(ValoreCambio, 6)
         Else
@@ -467,8 +467,8 @@ Partial Friend Class TransfersHQCompensazioniCorr
     End Sub
 
     Private Sub Received_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles received.Leave
-        If Not (IsNt(received.Text)) Then
-            ' The field always leaves with a two-decimal number, and empty becomes 0.
+        If Not (IsNt(received.Text)) And IsNumeric(received.Text) Then
+            ' The field always leaves with a two-decimal number, and empty or non-numeric becomes 0.
             received.Text = FormatNumber(received.Text, 2)
         Else
             received.Text = FormatNumber(0, 2)

@@ -77,9 +77,10 @@ Partial Public Class TransfersProjToOng
         End If
         ' Without an exchange rate the receipt row is not written, and there is no message.
         If IsNt(ExchangeRate_C.Text) Then Exit Sub
-        ' The net currency received is gross minus charges, for example 1000 - 25 = 975. Both
-        ' boxes must hold numbers here, because CDbl raises an exception on text it cannot parse.
-        received.Text = CDbl(grossbirr.Text) + 0 - (CDbl(Bankcharges.Text) + 0)
+        ' The net currency received is gross minus charges, for example 1000 - 25 = 975. Empty
+        ' charges count as 0; otherwise both boxes must hold numbers here, because CDbl raises an
+        ' exception on text it cannot parse.
+        received.Text = CDbl(grossbirr.Text) + 0 - (If(IsNt(Bankcharges.Text), 0, CDbl(Bankcharges.Text)) + 0)
         ' The euro amount received is the net currency amount divided by the rate, rounded to 2
         ' places. For example, 975 / 1.5 gives 650.00. A rate of 0 gives infinity, which cannot
         ' convert to Decimal and raises OverflowException.
@@ -203,8 +204,8 @@ Partial Public Class TransfersProjToOng
         ' selezione del conto transfers o del conto banca dove sono contabilizzati gli oneri
         sql = sql & vbCrLf & " and  (idconto = " & F_ContoTransfers() & " or idconto = " & C_ContoBanca_C & ")"
 
-        ' From here on, any runtime error resumes at the statement after the failing one, so the
-        ' method always runs to its end.
+        ' From here on, any runtime error closes the open recordsets and is passed on to the
+        ' caller.
         On Error GoTo err_openRsTemp
 
         rrcd20.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
@@ -296,7 +297,13 @@ Partial Public Class TransfersProjToOng
         End With
         Exit Sub
 err_openRsTemp:
-        Resume Next
+        Dim errOneri As Exception = Err.GetException()
+        If rrcd20.State <> ObjectStateEnum.adStateClosed Then rrcd20.Close()
+        If rrcd1.State <> ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        Throw errOneri
     End Sub
     Private Sub SalvaRigaS()
         If IsNt(Numerotransazione_S.Text) Then Exit Sub

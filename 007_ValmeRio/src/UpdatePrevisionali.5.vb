@@ -27,6 +27,7 @@ Partial Module UpdatePrevisionali
         ' A keyset cursor returns a usable RecordCount after MoveLast, and the progress step needs
         ' it. MoveFirst then goes back to the first project before the loop.
         rs.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+        If rs.State <> ADODB.ObjectStateEnum.adStateOpen Then Exit Sub
 
         Dim step1 As Double = 0
         Dim IntValoreProgressBar As Double = 0
@@ -350,6 +351,9 @@ Partial Module UpdatePrevisionali
             sql += vbCrLf & "                                      WHERE  idconto = progettitransfers.idconto AND pp1.numerotransazione = pp.numerotransazione AND pp1.idsede = pp.idsede))"
             If IsNt(IdProgetto) = False Then
                 sql += vbCrLf & " where ProgettiTransfers.IdProgetto=" & IdProgetto
+            End If
+            If IsNt(AnnoPrev) = False Then
+                sql += vbCrLf & " AND ProgettiTransfers.Anno=" & AnnoPrev
             End If
             cn.Execute(sql)
 
