@@ -18,32 +18,14 @@ Public Class SvisteIssue64cTests
         Azienda.Campo("VariabiliComuni", "Id_Progetto") = 0
     End Sub
 
-    ''' <summary>Fills the form: "X=v" types a text or picks a list entry, "X!" leaves the control.</summary>
-    Private Shared Function Compila(f As Form, ParamArray campi() As String) As List(Of String)
-        Dim messaggi As New List(Of String)
-        For Each campo In campi
-            Dim nome = campo.TrimEnd("!"c).Split("="c)(0)
-            Dim c = Controllo(f, nome)
-            If campo.EndsWith("!") Then
-                messaggi.AddRange(Azienda.ModaliChiuse(Sub() Azienda.Evento(c, "OnLeave", EventArgs.Empty)))
-            ElseIf TypeOf c Is ComboBox Then
-                Scegli(f, nome, CInt(campo.Split("="c)(1)))
-            Else
-                c.Text = campo.Split("="c)(1)
-            End If
-        Next
-        Return messaggi
-    End Function
-
     ''' <summary>A change of 100 euro into 13000 shillings with the charges left empty, the case the
     ''' form treats as no charges, posts Nairobi's side too (the empty charges failed a conversion
     ''' and the incoming entries were never written, with no message).</summary>
     <Fact>
     Public Sub UnCambioSenzaSpeseEntraNelProgetto()
         Dim f = Apri("TransfersHQCambiaValutaIE")
-        Compila(f, "Iddate=20/03/2024", "DcProgetto=10000001", "DcProgetto1=10000002", "DcProgetto1!", "DCBanca1=100", "DcBanca2=110", "DataCombo1=1001", "DataCombo2=1002", "Descrizione=Cambio", "AmountInCurrency=100", "NetTransferred=100", "grossbirr=13000", "received=13000", "Bankcharges=", "CambiatiInforEuro=100", "DiffCambioCambiati=0", "ExchangeRate=1", "ExchangeRate_C=130")
-        Dim avviso = CStr(Azienda.Chiama("ModuleTraduzioni", "S_InfoRcdNr"))
-        Dim n = Clic(f, "Command1").Where(Function(m) m.StartsWith(avviso)).Select(Function(m) CInt(m.Substring(avviso.Length))).ToList()
+        TrasferimentiTraSediTests.Compila(f, "Iddate=20/03/2024", "DcProgetto=10000001", "DcProgetto1=10000002", "DcProgetto1!", "DCBanca1=100", "DcBanca2=110", "DataCombo1=1001", "DataCombo2=1002", "Descrizione=Cambio", "AmountInCurrency=100", "NetTransferred=100", "grossbirr=13000", "received=13000", "Bankcharges=", "CambiatiInforEuro=100", "DiffCambioCambiati=0", "ExchangeRate=1", "ExchangeRate_C=130")
+        Dim n = TrasferimentiTraSediTests.Numeri(Clic(f, "Command1"))
         Assert.Equal(2, n.Count)
         Assert.Equal("110:100-0 200:0-100", Movimenti(n(1)))
     End Sub
@@ -53,7 +35,7 @@ Public Class SvisteIssue64cTests
     <Fact>
     Public Sub LeSpeseConGliEuroAZeroNonFermanoLaMaschera()
         Dim f = Apri("TransfersHQCambiaValutaIE")
-        Compila(f, "grossbirr=13000", "CambiatiInforEuro=0,0", "Bankcharges=0", "Bankcharges!")
+        TrasferimentiTraSediTests.Compila(f, "grossbirr=13000", "CambiatiInforEuro=0,0", "Bankcharges=0", "Bankcharges!")
         Assert.Equal(FormatNumber(1, 6), Controllo(f, "ExchangeRate_C").Text)
     End Sub
 End Class

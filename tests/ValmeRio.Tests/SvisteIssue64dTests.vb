@@ -24,42 +24,15 @@ Public Class SvisteIssue64dTests
         Azienda.Campo("VariabiliComuni", "Id_Progetto") = 0
     End Sub
 
-    ''' <summary>Types "X=v" (a list entry by its value in a combo), leaves "X!", enters "X?" and
-    ''' presses Enter in "X^".</summary>
-    Private Shared Function Compila(f As Form, ParamArray campi() As String) As List(Of String)
-        Dim messaggi As New List(Of String)
-        For Each campo In campi
-            Dim c = Controllo(f, campo.TrimEnd("!"c, "?"c, "^"c).Split("="c)(0))
-            If campo.EndsWith("!") Then
-                messaggi.AddRange(Azienda.ModaliChiuse(Sub() Azienda.Evento(c, "OnLeave", EventArgs.Empty)))
-            ElseIf campo.EndsWith("?") Then
-                messaggi.AddRange(Azienda.ModaliChiuse(Sub() Azienda.Evento(c, "OnEnter", EventArgs.Empty)))
-            ElseIf campo.EndsWith("^") Then
-                messaggi.AddRange(Azienda.ModaliChiuse(Sub() Azienda.Evento(c, "OnKeyPress", New KeyPressEventArgs(ChrW(13)))))
-            ElseIf TypeOf c Is ComboBox Then
-                Scegli(f, c.Name, CInt(campo.Split("="c)(1)))
-            Else
-                c.Text = campo.Split("="c)(1)
-            End If
-        Next
-        Return messaggi
-    End Function
-
     Private Numero As Integer
 
     ''' <summary>Roma sends 100 euro that Nairobi's bank takes as 13000 shillings; returns the
     ''' correction of its counterpart entry (number in Numero), opened as the ledgers hand it on.</summary>
     Private Function Correzione() As Form
         Dim f = Apri("TransfersHQCambiaValutaIE")
-        Compila(f, "Iddate=20/03/2024", "DcProgetto=10000001", "DcProgetto1=10000002", "DcProgetto1!", "DCBanca1=100", "DcBanca2=110", "DataCombo1=1001", "DataCombo2=1002", "Descrizione=Cambio",
-                "AmountInCurrency=100", "NetTransferred=100", "grossbirr=13000", "received=13000", "Bankcharges=0", "CambiatiInforEuro=100", "DiffCambioCambiati=0", "ExchangeRate=1", "ExchangeRate_C=130")
-        Dim avviso = CStr(Azienda.Chiama("ModuleTraduzioni", "S_InfoRcdNr"))
-        Numero = CInt(Clic(f, "Command1").Last(Function(m) m.StartsWith(avviso)).Substring(avviso.Length))
-        Azienda.ChiudiForm()
-        Azienda.Campo("VariabiliComuni", "N_transizione") = Numero
-        Azienda.Campo("VariabiliComuni", "Sede_Passaggio") = 1
-        Azienda.ModaliChiuse(Sub() Azienda.Chiama("ChiamaCorrezioneContabilità", "Correggi_Contabilità"))
-        Return Azienda.Maschera("TransfersHQCambiaValutaIECorr")
+        TrasferimentiTraSediTests.Compila(f, TrasferimentiTraSediTests.Cambio)
+        Numero = TrasferimentiTraSediTests.Numeri(Clic(f, "Command1")).Last()
+        Return TrasferimentiTraSediTests.Correggi(Numero, "TransfersHQCambiaValutaIECorr")
     End Function
 
     ''' <summary>130 shillings of bank charges at 130 a euro: the bank takes 99 euro and the charges
@@ -67,7 +40,7 @@ Public Class SvisteIssue64dTests
     <Fact>
     Public Sub LeSpeseBancarieNonSbilancianoIlCambio()
         Dim f = Correzione()
-        Compila(f, "Bankcharges=130", "Bankcharges!", "DcSpese=130", "DcDCambio^")
+        TrasferimentiTraSediTests.Compila(f, "Bankcharges=130", "Bankcharges!", "DcSpese=130", "DcDCambio^")
         Clic(f, "Command1")
         Assert.Equal("110:99-0 130:1-0 200:0-100", Movimenti(Numero))
     End Sub
@@ -77,7 +50,7 @@ Public Class SvisteIssue64dTests
     <Fact>
     Public Sub SenzaSpeseBancarieLaCorrezioneSiRegistra()
         Dim f = Correzione()
-        Compila(f, "Bankcharges=", "DcSpese?")
+        TrasferimentiTraSediTests.Compila(f, "Bankcharges=", "DcSpese?")
         Clic(f, "Command1")
         Assert.Equal("110:100-0 200:0-100", Movimenti(Numero))
     End Sub
@@ -88,7 +61,7 @@ Public Class SvisteIssue64dTests
     <Fact>
     Public Sub UnaDifferenzaCambioConIlSuoContoSiRegistra()
         Dim f = Correzione()
-        Compila(f, "DiffCambioCambiati=5", "DcDCambio=140")
+        TrasferimentiTraSediTests.Compila(f, "DiffCambioCambiati=5", "DcDCambio=140")
         Clic(f, "Command1")
         Assert.Equal(5D, CDec(Azienda.Sql(Ditta.Db, "select sum(eurodepositi) from partitadoppia where idconto = 140").Rows(0)(0)))
     End Sub

@@ -21,21 +21,6 @@ Public Class SvisteIssue64eTests
         Azienda.Campo("VariabiliComuni", "Id_Progetto") = 0
     End Sub
 
-    ''' <summary>Types a text ("X=v"), picks a list entry by its value (combo "X=v"), leaves ("X!")
-    ''' or presses Enter in ("X^") a control.</summary>
-    Private Shared Sub Compila(f As Form, ParamArray campi() As String)
-        For Each campo In campi
-            Dim nome = campo.TrimEnd("!"c, "^"c).Split("="c)(0)
-            Dim c = Controllo(f, nome)
-            Select Case campo.Last()
-                Case "!"c : Azienda.ModaliChiuse(Sub() Azienda.Evento(c, "OnLeave", EventArgs.Empty))
-                Case "^"c : Azienda.ModaliChiuse(Sub() Azienda.Evento(c, "OnKeyPress", New KeyPressEventArgs(ChrW(13))))
-                Case Else
-                    If TypeOf c Is ComboBox Then Scegli(f, nome, CInt(campo.Split("="c)(1))) Else c.Text = campo.Split("="c)(1)
-            End Select
-        Next
-    End Sub
-
     ''' <summary>50 euro from Roma's project and bank to Nairobi's, with the bank charges given.</summary>
     Private Shared Function Compensazione(spese As String) As String()
         Return {"Iddate=27/03/2024", "DcProgetto=10000001", "DcProgetto!", "DcProgetto1=10000002", "DcProgetto1!", "DCBanca1=100", "DcBanca2=110", "DataCombo1=1001", "DataCombo2=1001", "Descrizione=Compensazione", "AmountInCurrency=50", "AmountInCurrency^", "NetTransferred=50", "Grossbirr=50", "received=50", "Bankcharges=" & spese, "CambiatiInforEuro=50", "DiffCambioCambiati=0", "ExchangeRate=1", "ExchangeRate_C=1"}
@@ -47,9 +32,8 @@ Public Class SvisteIssue64eTests
     <Fact>
     Public Sub SenzaSpeseBancarieLaCompensazioneEntraNellaSede()
         Dim f = Apri("TransfersHQCompensazioni")
-        Compila(f, Compensazione(""))
-        Dim avviso = CStr(Azienda.Chiama("ModuleTraduzioni", "S_InfoRcdNr"))
-        Dim n = Clic(f, "Command1").Where(Function(m) m.StartsWith(avviso)).Select(Function(m) CInt(m.Substring(avviso.Length))).ToList()
+        TrasferimentiTraSediTests.Compila(f, Compensazione(""))
+        Dim n = TrasferimentiTraSediTests.Numeri(Clic(f, "Command1"))
         Assert.Equal(2, n.Count)
         Assert.Equal("100:0-50 200:50-0", Movimenti(n(0)))
         Assert.Equal("110:50-0 200:0-50", Movimenti(n(1)))
@@ -60,7 +44,7 @@ Public Class SvisteIssue64eTests
     <Fact>
     Public Sub SenzaNettoIlTassoDelTrasferimentoTornaAUno()
         Dim f = Apri("TransfersHQCompensazioni")
-        Compila(f, "AmountInCurrency=100", "ExchangeRate=2", "ExchangeRate_C=3", "NetTransferred=", "NetTransferred!")
+        TrasferimentiTraSediTests.Compila(f, "AmountInCurrency=100", "ExchangeRate=2", "ExchangeRate_C=3", "NetTransferred=", "NetTransferred!")
         Assert.Equal(FormatNumber(1, 6), Controllo(f, "ExchangeRate").Text)
         Assert.Equal("3", Controllo(f, "ExchangeRate_C").Text)
     End Sub

@@ -42,8 +42,7 @@ Public Class SvisteIssue64fTests
         Scegli(f, "DataCombo2", 1001)
         Azienda.ModaliChiuse(Sub() Azienda.Evento(Controllo(f, "AmountInCurrency"), "OnKeyPress", New KeyPressEventArgs(ChrW(13))))
         Controllo(f, "ExchangeRate").Text = "1"
-        Dim avviso = CStr(Azienda.Chiama("ModuleTraduzioni", "S_InfoRcdNr"))
-        Dim n = Clic(f, "Command1").Where(Function(m) m.StartsWith(avviso)).Select(Function(m) CInt(m.Substring(avviso.Length))).ToList()
+        Dim n = TrasferimentiTraSediTests.Numeri(Clic(f, "Command1"))
         Assert.Equal(2, n.Count)
         Assert.Equal("110:0-150 200:150-0 210:0-150 270:150-0", Movimenti(n(0)))
         Assert.Equal("100:150-0 200:0-150 210:150-0 260:0-150", Movimenti(n(1)))

@@ -28,7 +28,7 @@ Public Class TrasferimentiTraSediTests
 
     ''' <summary>Fills a form as the user does: "X=v" types a text or picks a list entry by its
     ''' value, "X!" leaves the control, "X^" presses Enter in it, "X?" enters it.</summary>
-    Private Shared Function Compila(f As Form, ParamArray campi() As String) As List(Of String)
+    Friend Shared Function Compila(f As Form, ParamArray campi() As String) As List(Of String)
         Dim messaggi As New List(Of String)
         For Each campo In campi
             Dim nome = campo.TrimEnd("!"c, "^"c, "?"c).Split("="c)(0)
@@ -45,7 +45,7 @@ Public Class TrasferimentiTraSediTests
     End Function
 
     ''' <summary>The journal numbers that a save announced ("Registrazione Numero n").</summary>
-    Private Shared Function Numeri(messaggi As List(Of String)) As List(Of Integer)
+    Friend Shared Function Numeri(messaggi As List(Of String)) As List(Of Integer)
         Dim avviso = CStr(Azienda.Chiama("ModuleTraduzioni", "S_InfoRcdNr"))
         Return messaggi.Where(Function(m) m.StartsWith(avviso)).Select(Function(m) CInt(m.Substring(avviso.Length))).ToList()
     End Function
@@ -61,7 +61,7 @@ Public Class TrasferimentiTraSediTests
     End Function
 
     ''' <summary>Opens the correction of a transaction as the ledgers hand it on.</summary>
-    Private Shared Function Correggi(numero As Integer, maschera As String) As Form
+    Friend Shared Function Correggi(numero As Integer, maschera As String) As Form
         Azienda.ChiudiForm()
         Azienda.Campo("VariabiliComuni", "N_transizione") = numero
         Azienda.Campo("VariabiliComuni", "Sede_Passaggio") = 1
@@ -70,14 +70,14 @@ Public Class TrasferimentiTraSediTests
         Return Azienda.Maschera(maschera)
     End Function
 
-    Private Shared ReadOnly Cambio As String() = {"Iddate=20/03/2024", "DcProgetto=10000001", "DcProgetto1=10000002", "DcProgetto1!", "DCBanca1=100", "DcBanca2=110", "DataCombo1=1001", "DataCombo2=1002", "Descrizione=Cambio", "AmountInCurrency=100", "NetTransferred=100", "grossbirr=13000", "received=13000", "Bankcharges=0", "CambiatiInforEuro=100", "DiffCambioCambiati=0", "ExchangeRate=1", "ExchangeRate_C=130"}
+    Friend Shared ReadOnly Cambio As String() = {"Iddate=20/03/2024", "DcProgetto=10000001", "DcProgetto1=10000002", "DcProgetto1!", "DCBanca1=100", "DcBanca2=110", "DataCombo1=1001", "DataCombo2=1002", "Descrizione=Cambio", "AmountInCurrency=100", "NetTransferred=100", "grossbirr=13000", "received=13000", "Bankcharges=0", "CambiatiInforEuro=100", "DiffCambioCambiati=0", "ExchangeRate=1", "ExchangeRate_C=130"}
 
     Private Shared Function Compensazione(data As String) As String()
         Return {"Iddate=" & data, "DcProgetto=10000001", "DcProgetto!", "DcProgetto1=10000002", "DcProgetto1!", "DCBanca1=100", "DcBanca2=110", "DataCombo1=1001", "DataCombo2=1001", "Descrizione=Compensazione", "AmountInCurrency=50", "AmountInCurrency^", "NetTransferred=50", "Grossbirr=50", "received=50", "Bankcharges=0", "CambiatiInforEuro=50", "DiffCambioCambiati=0", "ExchangeRate=1", "ExchangeRate_C=1"}
     End Function
 
     ''' <summary>Nairobi's project gives 150 euro back to the NGO, from Nairobi's bank to Roma's.</summary>
-    Private Shared Function Restituzione(data As String) As String()
+    Friend Shared Function Restituzione(data As String) As String()
         Return {"Iddate=" & data, "AmountInCurrency=150", "NetTransferred=150", "grossbirr=150", "received=150", "Bankcharges=0", "CambiatiInforEuro=150", "DiffCambioCambiati=0",
                 "DcProgetto=10000002", "DcProgetto!", "DCBanca1=110", "DcBanca2=100", "DataCombo1=1001", "DataCombo2=1001", "AmountInCurrency^", "Description=Restituzione", "ExchangeRate=1", "ExchangeRate_C=1"}
     End Function
