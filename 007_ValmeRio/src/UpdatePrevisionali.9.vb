@@ -112,11 +112,11 @@ Partial Module UpdatePrevisionali
         ' Only report dates up to the project's extended end date (IdDateProroga) produce a year.
         sql = sql & vbCrLf & "                datereport ON progetti.ID = datereport.ID AND progetti.IdDateProroga >= datereport.IdData INNER JOIN"
         sql = sql & vbCrLf & "                progettitermine ON progetti.ID = progettitermine.ID"
-        ' The NOT EXISTS check is not tied to a project. A year is skipped once any row exists
+        ' The NOT EXISTS check is tied to the project. A year is skipped once the project has a row
         ' with IdTipoContributo 1 for this account and year. This also makes reruns skip years
         ' already loaded.
         sql = sql & vbCrLf & " Where NOT EXISTS(Select idconto from ProventiPartners P where IdTipoContributo = 1 AND  IdConto = " & C_ProventiPartner & "  "
-        sql = sql & vbCrLf & "  AND Anno =YEAR(datereport.IdData))"
+        sql = sql & vbCrLf & "  AND P.IdProgetto = progetti.ID AND Anno =YEAR(datereport.IdData))"
         sql = sql & vbCrLf & " "
         ' Several report dates in the same year collapse into one row per project and year. For
         ' example, report dates in March and September 2021 give one 2021 row.
@@ -219,7 +219,7 @@ Partial Module UpdatePrevisionali
         sql = sql & vbCrLf & " FROM  progetti INNER JOIN"
         sql = sql & vbCrLf & "                progettitermine ON progetti.ID = progettitermine.ID"
         sql = sql & vbCrLf & " Where NOT EXISTS(Select idconto from ProventiPartners P where IdTipoContributo = 1 AND  IdConto = " & C_ProventiPartner & "  "
-        sql = sql & vbCrLf & "  AND Anno =YEAR(Progetti.IdDateStart))"
+        sql = sql & vbCrLf & "  AND P.IdProgetto = progetti.ID AND Anno =YEAR(Progetti.IdDateStart))"
         sql = sql & vbCrLf & " "
         sql = sql & vbCrLf & " GROUP BY "
         sql = sql & vbCrLf & " progetti.ID"
@@ -345,15 +345,16 @@ Partial Module UpdatePrevisionali
         sql = sql & vbCrLf & " , PP.idsedeamm"
         cn.Execute(sql)
 
-        ' This update has no WHERE, so it rewrites Importo on every row of ProventiPartners. That
-        ' includes rows of other accounts, years and offices, and each one gets the project's full
-        ' donor share. For example, BudgetV 200000 with QuotaDonor 25 gives 50000. A project with
-        ' no progettiarchivio row gets NULL.
+        ' This update rewrites Importo only on rows of this account that still hold 0 and whose
+        ' project has a progettiarchivio row. Each one gets the project's full donor share. For
+        ' example, BudgetV 200000 with QuotaDonor 25 gives 50000.
         sql = "Update  proventipartners set importo ="
         sql = sql & vbCrLf & "   (SELECT BudgetV*QuotaDonor/100  AS Budget"
         sql = sql & vbCrLf & "              FROM progettiarchivio "
         sql = sql & vbCrLf & "              WHERE (progettiarchivio.IdProgetto = ProventiPartners.IdProgetto)"
         sql = sql & vbCrLf & " ) "
+        sql = sql & vbCrLf & " WHERE IdConto = " & C_ProventiPartner & " AND Importo = 0"
+        sql = sql & vbCrLf & " AND EXISTS (SELECT IdProgetto FROM progettiarchivio WHERE progettiarchivio.IdProgetto = ProventiPartners.IdProgetto)"
         cn.Execute(sql)
         Exit Sub
 errorHandler:
@@ -401,7 +402,7 @@ errorHandler:
         End With
         Exit Function
 errorHandler:
-        Resume Next
+        Exit Function
     End Function
 
     ''' <summary>
@@ -448,7 +449,7 @@ errorHandler:
         End With
         Exit Function
 errorHandler:
-        Resume Next
+        Exit Function
     End Function
 
 End Module
