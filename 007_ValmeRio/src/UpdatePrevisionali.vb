@@ -4,10 +4,10 @@ Partial Module UpdatePrevisionali
         ' Any error in an export resumes at the next statement, so later exports and Close_rrcd
         ' still run after an earlier one fails.
         On Error GoTo errore
-        ExpSaldoLiquido(F_sede, Id_Progetto, AnnoPrev)
-        ExpIncassiPrev(F_sede, Id_Progetto, AnnoPrev)
-        ExpInviiPrev(F_sede, Id_Progetto, AnnoPrev)
-        ExpSpesePrev(F_sede, Id_Progetto, AnnoPrev)
+        ExpSaldoLiquido(C_Sede, C_Progetto, AnnoPrev)
+        ExpIncassiPrev(C_Sede, C_Progetto, AnnoPrev)
+        ExpInviiPrev(C_Sede, C_Progetto, AnnoPrev)
+        ExpSpesePrev(C_Sede, C_Progetto, AnnoPrev)
         Close_rrcd()
         Exit Sub
 errore:
@@ -20,12 +20,12 @@ errore:
     Public Sub Aggiorna_MEP(ByVal anno As Integer, ByVal C_Progetto As Double, ByVal UsaSC As Boolean, ByVal PChiusi As Boolean)
         Dim C_SedeProgetto As Integer
 
+        If IsNothing.IsNt(C_Progetto) Then Exit Sub
+
         If TreatForms.IsLd("Avvio_Previsionali") Then
             Avvio_Previsionali.ProgressBar3.Visible = True
             Avvio_Previsionali.ProgressBar4.Visible = True
         End If
-
-        If IsNothing.IsNt(C_Progetto) Then Exit Sub
 
         ' A missing office defaults to 0, and a missing forecast year falls back to the year
         ' passed in.
