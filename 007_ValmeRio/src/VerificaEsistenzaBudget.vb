@@ -107,6 +107,7 @@ Errore:
             Exit Function
 Errore:
             verofalso = False
+            If cnloco.State <> ObjectStateEnum.adStateClosed Then cnloco.Close()
         End If
 
         VerificaFileLocoBudget = verofalso
@@ -168,7 +169,7 @@ Errore:
 
         verofalso = False
         If IsNt(TbLinput) Then
-            TbLinput = verofalso
+            VerificaNomeBudget = verofalso
             Exit Function
         End If
         On Error GoTo Errore
@@ -220,6 +221,7 @@ Errore:
 Errore:
         verofalso = False
         VerificaBudget = False
+        If cnsede.State <> ObjectStateEnum.adStateClosed Then cnsede.Close()
 
     End Function
 
@@ -255,6 +257,7 @@ Errore:
 Errore:
         verofalso = False
         VerificaBudget = False
+        If cnsede.State <> ObjectStateEnum.adStateClosed Then cnsede.Close()
     End Function
     ''' <summary>
     ''' Both the table name and the Access file path are required; if either is blank the result is
@@ -298,6 +301,7 @@ Errore:
         verofalso = False
         VerificaBudget = False
         VerificaBudgetPropostaMdb = verofalso
+        If cnsede.State <> ObjectStateEnum.adStateClosed Then cnsede.Close()
 
     End Function
     ''' <summary>
@@ -334,6 +338,7 @@ Errore:
         Exit Sub
 Errore:
         verofalso = False
+        If cnSedeNew.State <> ObjectStateEnum.adStateClosed Then cnSedeNew.Close()
 
 
     End Sub
@@ -366,6 +371,7 @@ Errore:
         Exit Sub
 Errore:
         verofalso = False
+        If cnSedeNew.State <> ObjectStateEnum.adStateClosed Then cnSedeNew.Close()
 
     End Sub
     ''' <summary>
@@ -388,6 +394,7 @@ Errore:
             ' CDbl turns the Object id into a number before it is placed in the SQL text.
             TblInput = "Select * from progetti where id = " & CDbl(idprogetto)
             rrcd10.Open(TblInput, ConnSource, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+            On Error GoTo Errore
             rrcd10.MoveFirst()
             TblInput = rrcd10.Fields("Description").Value
             rrcd10.Close()
@@ -407,6 +414,9 @@ Errore:
             Exit Sub
 Errore:
             verofalso = False
+            If rrcd10.State <> ObjectStateEnum.adStateClosed Then rrcd10.Close()
+            If ConnSource.State <> ObjectStateEnum.adStateClosed Then ConnSource.Close()
+            If cnSedeNew.State <> ObjectStateEnum.adStateClosed Then cnSedeNew.Close()
         End If
 
     End Sub
@@ -431,7 +441,7 @@ Errore:
             ConnSource = New Connection
 
             ConnSource.Open(ConnServer & "database=" & Nome_Db)
-
+            TblInput = "Select * from progetti where id = " & CDbl(idprogetto)
             rrcd10.Open(TblInput, ConnSource, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
             On Error Resume Next
             rrcd10.MoveFirst()
@@ -456,6 +466,8 @@ Errore:
 Errore:
             verofalso = False
             On Error Resume Next
+            If cnSedeNew.State <> ObjectStateEnum.adStateClosed Then cnSedeNew.Close()
+            If ConnSource.State <> ObjectStateEnum.adStateClosed Then ConnSource.Close()
         End If
 
 
