@@ -75,17 +75,23 @@ Errore:
             TblInput = "Select * from progetti where id = " & idprogetto
 
             rrcd10.Open(TblInput, CnDbSource, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+            If rrcd10.EOF Then
+                rrcd10.Close()
+                CnDbSource.Close()
+                verofalso = False
+                Exit Sub
+            End If
             rrcd10.MoveFirst()
             TblInput = rrcd10.Fields("Description").Value
             rrcd10.Close()
             CnDbSource.Close()
 
-            On Error Resume Next
+            On Error GoTo Errore
             CnSedeNew.Open("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & NomeFile & ";")
             rec = New Recordset
             On Error GoTo Errore
 
-            rec.Open(NomeTabellaSql(NomeProposta), CnSedeNew, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic, CommandTypeEnum.adCmdTable)
+            rec.Open(NomeTabellaSql(TblInput), CnSedeNew, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic, CommandTypeEnum.adCmdTable)
 
             rec.Close()
             rec = Nothing
@@ -94,7 +100,7 @@ Errore:
             verofalso = True
             Exit Sub
 Errore:
-            CnSedeNew.Close()
+            If CnSedeNew.State <> ObjectStateEnum.adStateClosed Then CnSedeNew.Close()
 
             verofalso = False
 
