@@ -316,8 +316,8 @@ Partial Friend Class VisualizzaAcquisti
 
         ' Nothing in this method traps errors before the later On Error, so a date box holding
         ' text that CDate cannot parse raises out of the click handler. With both dates filled,
-        ' BETWEEN is used; with only one, the comparison operator comes from MaggioreStringaData
-        ' or MinoreStringaData.
+        ' BETWEEN is used; with only one, > or < is compared with the date that MaggioreStringaData
+        ' or MinoreStringaData gives.
         If IsNt(DataFine.Text) = False And IsNt(DataInizio.Text) = False Then
             If InStr(Rigadr, sqlDeb, "where") <> 0 Then
                 sqlDeb &= " and "
@@ -398,6 +398,7 @@ Partial Friend Class VisualizzaAcquisti
         sqlDeb &= " by Datatransazione"
 
         Apri_Cs()
+        On Error GoTo ChiudiCs
         ' A new table is built for every search, so the grid never shows rows from the previous
         ' one.
         Elenco = New DataTable
@@ -457,6 +458,11 @@ Partial Friend Class VisualizzaAcquisti
             DataGrid1.Rows(PosDgv1).Selected = True
         End If
 
+        Exit Sub
+ChiudiCs:
+        Dim errCs As Exception = Err.GetException()
+        Cs_close(cs, Command)
+        Throw errCs
     End Sub
 
     ''' <summary>
