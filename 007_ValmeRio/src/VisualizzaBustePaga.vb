@@ -111,6 +111,7 @@ Partial Friend Class VisualizzaBustePaga
     ''' and hidden columns by index.
     ''' </summary>
     Private Sub Ridimensiona()
+        On Error GoTo errtab
 
 
         sql = " SELECT"
@@ -178,7 +179,7 @@ Partial Friend Class VisualizzaBustePaga
         sql = sql & vbCrLf & " , TassoCambio"
         sql = sql & vbCrLf & " , BP.IdContatto"
         sql = sql & vbCrLf & " , BP.DataTransazione"
-        ' UNION, not UNION ALL, so identical rows from different parts collapse into one. Every
+        ' UNION, not UNION ALL, so identical rows from the first four parts collapse into one. Every
         ' part must return the same 21 columns in the same order, and the grid code addresses them
         ' by index.
         sql = sql & vbCrLf & " UNION"
@@ -313,10 +314,9 @@ Partial Friend Class VisualizzaBustePaga
         sql = sql & vbCrLf & " INNER JOIN ElencoSedi ESA on ESA.IdSede=BP.idSedeAmm"
         sql = sql & vbCrLf & " INNER JOIN GruppiCoge GC ON BP.IdGruppo = GC.IdGruppo"
         sql = sql & vbCrLf & " INNER JOIN GruppiCogeRiclCee GCC ON Gcc.IdCodice=GC.IdGruppi AND GCC.IDMacroContiCoge= GC.IDMacro"
-        ' A row is excluded here if any one of the four tests matches, not only the 99/9 and 1/10
-        ' pairs. A row with IdTipoR 99 but Ordine other than 9 therefore falls in none of the
-        ' parts and is not shown.
-        sql = sql & vbCrLf & " WHERE NOT BP.IdContatto > 0 AND NOT IdTipoR = 99 AND NOT BP.Ordine = 9 AND NOT IdTipoR =1 AND NOT BP.Ordine = 10"
+        ' A row is excluded here only when it matches the 99/9 or the 1/10 pair, so a row with
+        ' IdTipoR 99 but Ordine other than 9 is shown in this part.
+        sql = sql & vbCrLf & " WHERE NOT BP.IdContatto > 0 AND NOT (IdTipoR = 99 AND BP.Ordine = 9) AND NOT (IdTipoR =1 AND BP.Ordine = 10)"
         sql = sql & F_Filtra()
         sql = sql & vbCrLf & " GROUP BY "
         sql = sql & vbCrLf & " NumeroTransazione"
@@ -334,7 +334,7 @@ Partial Friend Class VisualizzaBustePaga
         sql = sql & vbCrLf & " , BP.IdValuta"
         sql = sql & vbCrLf & " , TassoCambio"
 
-        sql = sql & vbCrLf & " UNION"
+        sql = sql & vbCrLf & " UNION ALL"
         sql = sql & vbCrLf & " SELECT"
         sql = sql & vbCrLf & "  NumeroTransazione"
         sql = sql & vbCrLf & "  , ESI.Città AS Sede"
@@ -390,8 +390,7 @@ Partial Friend Class VisualizzaBustePaga
 
 
 
-        ' Any failing statement from here to the handler change is skipped, so a failed query
-        ' leaves the grid bound to an empty or partial table instead of raising.
+        ' A failing statement from here to the handler change shows its error and ends the load.
         On Error GoTo errtab
 
         Apri_Cs()
@@ -502,7 +501,8 @@ Partial Friend Class VisualizzaBustePaga
 
         Exit Sub
 errtab:
-        Resume Next
+        MsgBox(Err.Description)
+        Exit Sub
 
     End Sub
 
