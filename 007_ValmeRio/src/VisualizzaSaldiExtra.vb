@@ -861,10 +861,10 @@ L0:
         ContoDataTable2 = New DataTable
         Command02 = cs.CreateCommand
         Command02.CommandText = sql
-        StringaExportDataGrid2 = Command01.CommandText
+        StringaExportDataGrid2 = Command02.CommandText
         ContoDataTable2.Clear()
         ContoDataTable2.Load(Command02.ExecuteReader)
-        Command01.Dispose()
+        Command02.Dispose()
         DataGrid2.InitializeLifetimeService()
         Dim Mybindingsource2 As BindingSource = New BindingSource(ContoDataTable2, Nothing)
         DataGrid2.ReadOnly = False
@@ -1001,7 +1001,7 @@ L0:
         ContoDataTable = New DataTable
         Command03 = cs.CreateCommand
         Command03.CommandText = sql
-        StringaExportDataGrid3 = Command01.CommandText
+        StringaExportDataGrid3 = Command03.CommandText
         ContoDataTable.Clear()
         ContoDataTable.Load(Command03.ExecuteReader)
         Command03.Dispose()
@@ -1182,7 +1182,7 @@ L0:
         sql = sql & vbCrLf & _
             " partitadoppia P"
         sql = sql & vbCrLf & _
-            " left JOIN .partitadoppiaExtra AS PE ON P.IDTransazione = PE.IdOrigine "
+            " left JOIN .partitadoppiaExtra AS PE ON P.IDTransazione = PE.IdOrigine AND PE.idprogettorendiconto = " & Id_Progetto & " "
         sql = sql & vbCrLf & _
             " left JOIN conti "
         sql = sql & vbCrLf & _
@@ -1370,7 +1370,7 @@ L0:
                 Excel.XlUnderlineStyle.xlUnderlineStyleNone
         End With
 
-        DataGrid1.Rows(0).Selected = True
+        If DataGrid1.Rows.Count > 0 Then DataGrid1.Rows(0).Selected = True
 
         ' Row 1 stays empty; the header goes in row 2 and data starts in row 3.
         Riga = 2
