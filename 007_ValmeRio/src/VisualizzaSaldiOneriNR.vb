@@ -88,10 +88,13 @@ Friend Class VisualizzaSaldiOneriNR
         ' Get the DataGridView to copy to the clipboard.
         DataGrid1.SelectAll()
         ' Hidden columns, such as IDConto, are not part of the clipboard content.
-        Clipboard.SetDataObject(DataGrid1.GetClipboardContent())
-        ' Paste the data into the worksheet.
-        xlSheet.Range("A1").Activate()
-        xlSheet.Paste()
+        Dim ContenutoGriglia As System.Windows.Forms.DataObject = DataGrid1.GetClipboardContent()
+        If Not ContenutoGriglia Is Nothing Then
+            Clipboard.SetDataObject(ContenutoGriglia)
+            ' Paste the data into the worksheet.
+            xlSheet.Range("A1").Activate()
+            xlSheet.Paste()
+        End If
 
         xlSheet.Cells.Select()
         xlSheet.Cells.RowHeight = 14.4
