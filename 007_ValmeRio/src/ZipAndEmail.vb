@@ -12,6 +12,8 @@ Friend Class ZipAndEmail
 	Private Declare Function OpenProcess Lib "kernel32.dll" (ByVal dwAccess As Integer, ByVal fInherit As Short, ByVal hObject As Integer) As Integer
     Private Declare Function TerminateProcess Lib "kernel32" (ByVal hProcess As Integer, ByVal uExitCode As Integer) As Integer
 	Private Declare Function CloseHandle Lib "kernel32" (ByVal hObject As Integer) As Integer
+	Private Declare Function WaitForSingleObject Lib "kernel32" (ByVal hHandle As Integer, ByVal dwMilliseconds As Integer) As Integer
+	Private Const INFINITE As Integer = &HFFFFFFFF
 	Private Const SYNCHRONIZE As Integer = &H100000
 	Private Const NORMAL_PRIORITY_CLASS As Integer = &H20
 	Dim verofalso As Boolean
@@ -111,7 +113,7 @@ Friend Class ZipAndEmail
         ' Next.
         Kill(txtFileZippato.Text)
 		
-		CmdLine = CmdLine & " " & txtFileZippato.Text & "  " & txtFileOrigine.Text
+		CmdLine = NomeProgrammaImp & " " & txtFileZippato.Text & "  " & txtFileOrigine.Text
 		Err.Clear()
 		Sui.cb = 0
 		Sui.cbReserved2 = 0
@@ -132,9 +134,14 @@ Friend Class ZipAndEmail
 		Sui.lpTitle = ""
 		Sui.wShowWindow = CShort(0)
 		
-		' CreateProcess returns as soon as the zip process starts and does not wait for it to
+		' CreateProcess returns as soon as the zip process starts, so the code waits here for it to
 		' finish. The only later check is whether the zip file exists on disk.
-		ret = CreateProcess(CStr(0), CmdLine, 0, 0, 1, NORMAL_PRIORITY_CLASS, 0, CStr(0), Sui, pi)
+		ret = CreateProcess(vbNullString, CmdLine, 0, 0, 1, NORMAL_PRIORITY_CLASS, 0, vbNullString, Sui, pi)
+		If ret <> 0 Then
+			WaitForSingleObject(pi.hProcess, INFINITE)
+			CloseHandle(pi.hThread)
+			CloseHandle(pi.hProcess)
+		End If
 	End Sub
 	
 	''' <summary>
@@ -196,9 +203,9 @@ Friend Class ZipAndEmail
 		MsgBox(S_Done, MsgBoxStyle.Information)
 		Exit Sub
 		
-' Any failing statement after this point is skipped, and execution continues with the next one.
+' Any failing statement after this point stops the send and the error is shown.
 Err_Handler:
-		Resume Next
+		MsgBox(Err.Description, MsgBoxStyle.Exclamation)
 	End Sub
 	
 	Private Sub ZipAndEmail_FormClosed(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
