@@ -101,10 +101,10 @@ Friend Class FrmBloccaFatture
 				' Locking covers every invoice of the row's contact, not only the selected
 				' invoice.
 				sql += vbCrLf & " where IDFornitore = " & DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("idFornitore").Value
-				sql1 += " where iddebito = " & DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("idFornitore").Value
+				sql1 += " where iddebito in (select iddebito from clienticrediti where IDFornitore = " & DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("idFornitore").Value & ")"
 			Else '=================================<<< FORNITORI
 				sql += vbCrLf & " where IDFornitore = " & DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("idFornitore").Value
-				sql1 += " where iddebito = " & DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("idFornitore").Value
+				sql1 += " where iddebito in (select iddebito from fornitoridebiti where IDFornitore = " & DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("idFornitore").Value & ")"
 			End If
 
 			EseguiSqlComm(sql)
@@ -131,10 +131,10 @@ Friend Class FrmBloccaFatture
 
 			If tipo = 1 Then
 				sql += vbCrLf & " where IDFornitore = " & DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("idFornitore").Value
-				sql1 += " where iddebito = " & DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("idFornitore").Value
+				sql1 += " where iddebito in (select iddebito from clienticrediti where IDFornitore = " & DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("idFornitore").Value & ")"
 			Else '=================================<<< FORNITORI
 				sql += vbCrLf & " where IDFornitore = " & DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("idFornitore").Value
-				sql1 += " where iddebito = " & DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("idFornitore").Value
+				sql1 += " where iddebito in (select iddebito from fornitoridebiti where IDFornitore = " & DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("idFornitore").Value & ")"
 			End If
 
 			EseguiSqlComm(sql)
@@ -193,7 +193,7 @@ Friend Class FrmBloccaFatture
 			sql += vbCrLf & " ClientiIncassi.ImportoPagato AS Pagato,"
 			sql += vbCrLf & " ClientiCrediti.IdPagamento, "
 			sql += vbCrLf & " CondizioniPagamento.Descrizione AS ModoPagamento, clienticrediti.bloccata,"
-			sql += vbCrLf & " contatti.nomesocietà"
+			sql += vbCrLf & " contatti.nomesocietà, ClientiCrediti.IdFornitore"
 			sql += vbCrLf & " FROM  "
 			sql += vbCrLf & " contatti "
 			sql += vbCrLf & " inner join ClientiCrediti "
@@ -221,7 +221,7 @@ Friend Class FrmBloccaFatture
 			sql += vbCrLf & " FornitoriPagamenti.ImportoPagato AS Pagato,"
 			sql += vbCrLf & " FornitoriDebiti.IdPagamento, "
 			sql += vbCrLf & " CondizioniPagamento.Descrizione AS ModoPagamento, FornitoriDebiti.bloccata,"
-			sql += vbCrLf & " contatti.nomesocietà"
+			sql += vbCrLf & " contatti.nomesocietà, FornitoriDebiti.IdFornitore"
 			sql += vbCrLf & " FROM  "
 			sql += vbCrLf & " contatti "
 			sql += vbCrLf & " inner join FornitoriDebiti "
@@ -266,7 +266,7 @@ Friend Class FrmBloccaFatture
 		DataGrid1.ReadOnly = True
 		On Error Resume Next
 		' Column indexes follow the SELECT order: 0 IdDebito, 1 NumeroFattura, and so on up to 9
-		' bloccata and 10 nomesocietà. Reordering the SELECT shifts every setting below.
+		' bloccata, 10 nomesocietà and 11 IdFornitore. Reordering the SELECT shifts every setting below.
 		With DataGrid1
 			For i = 1 To .Columns.Count - 1
 				.Columns(i).ReadOnly = True
@@ -299,6 +299,7 @@ Friend Class FrmBloccaFatture
 			.Columns(8).Visible = False
 			.Columns(9).Width = 120
 			.Columns(10).Width = 280
+			.Columns(11).Visible = False
 		End With
 
 		' Amounts show four decimals with the culture's separators, e.g. 1234.5 becomes 1,234.5000
