@@ -98,26 +98,37 @@ Partial Module FunzioniBudget
 
         'se la data è minore dell'ultima registrazione devo mettere quella della registrazione
         Dim DataProgetto As Date = F_DataMassima(C_Progetto)
-        ' F_DataMassima returns Today when the project has no bookings, so in that case an end
-        ' date already in the past becomes Today.
-        If F_DateEndContab < DataProgetto Then
+        ' F_DataMassima returns Today when the project has no bookings, so the end date is only
+        ' moved when a booking date exists.
+        If F_DateEndContab < DataProgetto AndAlso HaRegistrazioni(C_Progetto) Then
             F_DateEndContab = F_DataMassima(C_Progetto)
         End If
 
+    End Function
+    Private Function HaRegistrazioni(ByVal C_Progetto As Double) As Boolean
+        Dim Cmd As New ADODB.Command
+        Dim Rs As ADODB.Recordset
+        Cmd.ActiveConnection = cn
+        Cmd.CommandText = "select count(*) as quante from partitadoppia where idprogettorendiconto = ?" _
+            & " and (dataTransazione is not null or DataReport is not null or datafattura is not null)"
+        Cmd.Parameters.Append(Cmd.CreateParameter("idprogetto", DataTypeEnum.adDouble, ParameterDirectionEnum.adParamInput, , C_Progetto))
+        Rs = Cmd.Execute()
+        HaRegistrazioni = CDbl(Rs.Fields("quante").Value) > 0
+        Rs.Close()
     End Function
     Public Function F_DataMinima(ByRef C_Progetto As Double) As Date
         Dim Rs As ADODB.Recordset
 
         F_DataMinima = Today
         If IsNt(C_Progetto) Then Exit Function
+        F_DataMinima = Date.MaxValue
 
         Rs = New ADODB.Recordset
         Rs.Open("select min(dataTransazione) as iddatestart from partitadoppia where idprogettorendiconto = " & C_Progetto, cn, 3, 3)
 
         If Rs.EOF = False Then
-            ' The first non-null minimum replaces Today outright; the next two only lower it. If
-            ' the transaction minimum is null, Today stays the upper bound, so report or invoice
-            ' dates after today are not taken.
+            ' The first non-null minimum is taken outright; the next two only lower it. Today is
+            ' returned only when all three minimums are null.
             If IsNt(Rs.Fields("IdDateStart").Value) = False Then
                 F_DataMinima = CDate(Rs.Fields("IdDateStart").Value)
             End If
@@ -141,6 +152,7 @@ Partial Module FunzioniBudget
             End If
         End If
         Rs.Close()
+        If F_DataMinima = Date.MaxValue Then F_DataMinima = Today
 
 
     End Function
@@ -149,6 +161,7 @@ Partial Module FunzioniBudget
 
         F_DataMassima = Today
         If IsNt(C_Progetto) Then Exit Function
+        F_DataMassima = Date.MinValue
 
         Rs = New ADODB.Recordset
         Rs.Open("select max(dataTransazione) as iddatestart from partitadoppia where idprogettorendiconto = " & C_Progetto, cn, 3, 3)
@@ -157,8 +170,8 @@ Partial Module FunzioniBudget
                 F_DataMassima = CDate(Rs.Fields("IdDateStart").Value)
             End If
         End If
-        ' This mirrors F_DataMinima: the first non-null maximum replaces Today and the next two
-        ' only raise it. With a null transaction maximum, dates before today are not taken.
+        ' This mirrors F_DataMinima: the first non-null maximum is taken and the next two only
+        ' raise it. Today is returned only when all three maximums are null.
         Rs.Close()
 
         Rs.Open("select max(DataReport) as iddatestart from partitadoppia where idprogettorendiconto = " & C_Progetto, cn, 3, 3)
@@ -176,6 +189,7 @@ Partial Module FunzioniBudget
             End If
         End If
         Rs.Close()
+        If F_DataMassima = Date.MinValue Then F_DataMassima = Today
     End Function
     Public Function F_DateEnd(ByRef C_Progetto As Double) As Date
         Dim Rs As ADODB.Recordset
@@ -424,6 +438,7 @@ Partial Module FunzioniBudget
         rs.Open(Ssql, cn, 3, 3)
         If rs.EOF = False Then
             For i = 1 To 12
+                If rs.EOF Then Continue For
                 ArrDate(i) = rs.Fields("iddata").Value
                 rs.MoveNext()
             Next i
@@ -439,6 +454,7 @@ Partial Module FunzioniBudget
         rs.Open(Ssql, cn, 3, 3)
         ' After a full report loop, revisions go in from slot 13. The loop stops once i reaches
         ' 17, so at most four revisions land in slots 13 to 16, and slot 17 keeps the zero date.
+        i = 13
         Do Until rs.EOF
             ArrDate(i) = rs.Fields("iddata").Value
             i = i + 1
