@@ -20,8 +20,8 @@ Partial Friend Class I_partita_doppiaAmantiXls
         sql = sql & vbCrLf & " NomeConto + '  ' +  contoreport as nomeconto"
         sql = sql & vbCrLf & " from conti "
         ' Only accounts used on either side of an entry in NomeTabella are listed.
-        sql = sql & vbCrLf & " where exists(select idconto from   " & NomeTabella & " where conti.idconto=" & NomeTabella & ".idconto) "
-        sql = sql & vbCrLf & " or exists(select idconto from   " & NomeTabella & " where conti.idconto=" & NomeTabella & ".idcontocp) "
+        sql = sql & vbCrLf & " where (exists(select idconto from   " & NomeTabella & " where conti.idconto=" & NomeTabella & ".idconto) "
+        sql = sql & vbCrLf & " or exists(select idconto from   " & NomeTabella & " where conti.idconto=" & NomeTabella & ".idcontocp)) "
         sql = sql & vbCrLf & " and "
 
         sql = sql & ApriDbSede.Stringa
@@ -53,7 +53,7 @@ Partial Friend Class I_partita_doppiaAmantiXls
         CaricaValoriControlli.CaricaCB(DataCombo6, sql, "nomesocietà", "idcontatto")
         '        ''''''''''''''CARICA FILTRI DA PARAMETRI DB
         If IsNt(C_ContoF) = False Then
-            DataCombo5.Text = CaricaValoriControlli.CaricaValore("conti", "nomeconto", "idconto", C_ContoF)
+            DataCombo5.Text = CaricaValoriControlli.CaricaValore("conti", "NomeConto + '  ' +  contoreport", "idconto", C_ContoF)
         End If
         If IsNt(C_ContattoF) = False Then
             ' The display expression matches the one used for the list, so the saved contact is
@@ -71,6 +71,7 @@ Partial Friend Class I_partita_doppiaAmantiXls
         sql = "select * from partitadoppia where numerotransazione = " & N_transizione & " and idsede = " & Sede_Passaggio
         With TabellaIN
             .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+            If Err.Number <> 0 Then Exit Sub
             Do While Not .EOF
                 If .Fields("idconto").Value = C_Conto Then
                     If Not IsNt(.Fields("Spunta").Value) Then
@@ -453,12 +454,14 @@ Partial Friend Class I_partita_doppiaAmantiXls
 
         TraduciFormDataGrid_i_partita_doppiaAmantiXls()
 
-        ' pos must be a valid row index for the reloaded rows.
-        DataGrid2.FirstDisplayedScrollingRowIndex = pos
-        DataGrid2.Rows(DataGrid2.FirstDisplayedScrollingRowIndex).Selected = False
+        ' pos is applied only when it is a valid row index for the reloaded rows.
+        If pos < DataGrid2.Rows.Count Then
+            DataGrid2.FirstDisplayedScrollingRowIndex = pos
+            DataGrid2.Rows(DataGrid2.FirstDisplayedScrollingRowIndex).Selected = False
+        End If
 
         ' Clears the selection the grid places on the first row after binding.
-        DataGrid2.Rows(0).Selected = False
+        If DataGrid2.Rows.Count > 0 Then DataGrid2.Rows(0).Selected = False
 
     End Sub
 
