@@ -26,13 +26,13 @@ Partial Friend Class M_RipartisciCorMR
             sql = "UPDATE TempLggMR" & NomePc
             ' Share of the original amount as a percentage, rounded to 10 places. Example:
             ' deposits 0, withdrawals 250, origin 1000 gives (0-250)/1000*100 = -25, which the
-            ' next update turns into 25. A zero origin makes SQL Server reject the whole update;
-            ' On Error Resume Next lets the method go on with QuotaPR unchanged.
-            sql = sql & vbCrLf & " SET  QuotaPR = Round((EuroDepositi-EuroPrelievi)/EuroOrigine*100,10) "
+            ' next update turns into 25. A zero origin gives a null share for that row only, and
+            ' the other rows are still updated.
+            sql = sql & vbCrLf & " SET  QuotaPR = Round((EuroDepositi-EuroPrelievi)/NULLIF(EuroOrigine,0)*100,10) "
             cn.Execute(sql)
         Else
             sql = "UPDATE TempLggMR" & NomePc
-            sql = sql & vbCrLf & " SET  QuotaPR = Round((importoDepositi-ImportoPrelievi)/ImportoOrigine*100,10) "
+            sql = sql & vbCrLf & " SET  QuotaPR = Round((importoDepositi-ImportoPrelievi)/NULLIF(ImportoOrigine,0)*100,10) "
             cn.Execute(sql)
         End If
         sql = "UPDATE TempLggMR" & NomePc
