@@ -140,7 +140,7 @@ Friend Class Movimenti_contoExtraErrori
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
         Dim OutDate As Boolean
 
-        ' Enter reloads whether or not the end date parsed.
+        ' Enter reloads when the end date is empty or parsed.
         If KeyAscii = 13 Then
             Dim SDataFine As String
             If IsNt(DataFine.Text) Then
@@ -148,6 +148,7 @@ Friend Class Movimenti_contoExtraErrori
                 SDataFine = DataFine.Text
                 Formatta_data(SDataFine, OutDate)
                 If Not OutDate Then
+                    Exit Sub
                 Else
                     DataFine.Text = SDataFine
                     SDataFine = DateSerial(
@@ -198,9 +199,8 @@ Friend Class Movimenti_contoExtraErrori
             sql = sql & vbCrLf & " ))) and "
         End If
         sql = sql & vbCrLf & " P.idconto = " & Id_ContoImport
-        ' The totals use NomeContabilità rather than the joined grid query. Here an end date given
-        ' on its own adds no date condition, so the balances can cover more entries than the grid
-        ' shows.
+        ' The totals use NomeContabilità rather than the joined grid query. An end date given
+        ' on its own is applied as in the grid query.
         If Not IsNt(DataInizio.Text) And Not IsNt(DataFine.Text) Then
 
             If Check2.CheckState = System.Windows.Forms.CheckState.Checked Then
@@ -212,6 +212,14 @@ Friend Class Movimenti_contoExtraErrori
             sql = sql & vbCrLf & " and "
             sql = sql & StringaData(CDate(DataFine.Text))
         Else
+            If Not IsNt(DataFine.Text) Then
+                If Check2.CheckState = System.Windows.Forms.CheckState.Checked Then
+                    sql = sql & vbCrLf & "  and  P.DataTransazione < "
+                Else
+                    sql = sql & vbCrLf & " and DataReport < "
+                End If
+                sql = sql & MinoreStringaData(CDate(DataFine.Text))
+            End If
             If Not IsNt(DataInizio.Text) Then
                 InizioPeriodo = DateSerial(Year(CDate(DataInizio.Text)), Month(CDate(DataInizio.Text)), Day(CDate(DataInizio.Text)))
                 periodo = DateSerial(Year(CDate(DataInizio.Text)), Month(CDate(DataInizio.Text)), Day(CDate(DataInizio.Text)) - 1)
@@ -253,6 +261,8 @@ Friend Class Movimenti_contoExtraErrori
         Pagato_locale = 0
         Saldo_euro = 0
         Saldo_locale = 0
+        DReport = 0
+        AReport = 0
         rrcd0.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If Not rrcd0.EOF Then
 
@@ -404,8 +414,8 @@ errori:
             .Shadow = False
             .Underline = Microsoft.Office.Interop.Excel.XlUnderlineStyle.xlUnderlineStyleNone
         End With
-        ' This needs at least one row in the grid.
-        DataGrid1.Rows(0).Selected = True
+        ' The first row is selected when the grid has one.
+        If DataGrid1.Rows.Count > 0 Then DataGrid1.Rows(0).Selected = True
         RSGed = 2
         ' The header goes in row 2 and data starts at row 3. Visible columns are exported, plus
         ' datatransazione even when hidden. With no wildcards, Like here compares the lowercased
