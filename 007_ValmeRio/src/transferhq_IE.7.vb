@@ -18,6 +18,7 @@ Partial Friend Class Transferhq_IE
 		r_id_tras.Open("Select * from Transfershq where id=" & Id_Transferhq, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 		If r_id_tras.EOF Then
 			r_id_tras.Close()
+			Me.Cursor = System.Windows.Forms.Cursors.Default
 			
 		Else
 			If Not IsNothing.IsNt(r_id_tras.Fields("Iddate").Value) Then Iddate.Text = r_id_tras.Fields("Iddate").Value
@@ -111,8 +112,6 @@ Partial Friend Class Transferhq_IE
 			' ValutaCaricata overrides Valuta; the save writes the same currency to both fields.
 			If Not IsNothing.IsNt(r_id_tras.Fields("ValutaCaricata").Value) Then
 				C_Valuta_2_C = r_id_tras.Fields("ValutaCaricata").Value
-			Else
-				C_Valuta_2_C = 0
 			End If
 			' Project 10000001 takes its currency list from sede 1 instead of the record's sede.
 			If C_progetto_Crendiconto_C = 10000001 Then
@@ -210,7 +209,11 @@ Partial Friend Class Transferhq_IE
 			.Fields("Transfercharges").Value = 0
 			' The NetTransferred box holds the gross amount, so the stored net is gross minus the
 			' exchange difference. For example, 1000 - 25 = 975.
-			.Fields("NetTransferred").Value = CDbl(NetTransferred.Text) + 0 - (CDbl(DiffCambioCambiati.Text) + 0)
+			If IsNothing.IsNt(DiffCambioCambiati.Text) Then
+				.Fields("NetTransferred").Value = CDbl(NetTransferred.Text) + 0
+			Else
+				.Fields("NetTransferred").Value = CDbl(NetTransferred.Text) + 0 - (CDbl(DiffCambioCambiati.Text) + 0)
+			End If
 			.Fields("grossbirr").Value = grossbirr.Text
 			.Fields("bankcharges").Value = Bankcharges.Text
 			.Fields("Received").Value = received.Text
