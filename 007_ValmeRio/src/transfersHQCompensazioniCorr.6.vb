@@ -23,9 +23,9 @@ Partial Friend Class TransfersHQCompensazioniCorr
         ' it keeps its current value, which later becomes IdSedeCompetenza.
         If IsNt(C_ProgettoRendiconto) = False And C_ProgettoRendiconto > 10000001 Then C_SedeC = Sede_progetto(C_ProgettoRendiconto)
 
-        ' From here, a runtime error in a statement moves on to the next statement instead of
+        ' From here, a runtime error in a statement goes to the Err1 handler instead of
         ' leaving the method.
-        On Error Resume Next
+        On Error GoTo Err1
         ' If the date fails this check, nothing is written and focus returns to the date box.
         If DataDefinitivaLeggi(CDate(Iddate.Text)) = False Then Iddate.Focus() : Exit Sub
 
@@ -41,6 +41,7 @@ Partial Friend Class TransfersHQCompensazioniCorr
         If IsNumeric(ExchangeRate.Text) = False Then Exit Sub
         If IsNumeric(ExchangeRate_C.Text) = False Then Exit Sub
         Dim numerotransazione As Double
+        Dim inTrans As Boolean
 
         numerotransazione = Numerotransazione_S.Text
 
@@ -53,6 +54,7 @@ Partial Friend Class TransfersHQCompensazioniCorr
         ' amount pairs of each row agree.
         If C_ValutaSC = 1001 Then Parziale_Euro_Cambiato = Importo_cambiato
 
+        cn.BeginTrans() : inTrans = True
         rrcd4.AddNew()
 
         rrcd4("idprogetto").Value = 10000001
@@ -119,7 +121,7 @@ Partial Friend Class TransfersHQCompensazioniCorr
         If IsNt(C_SedeAmm) Then C_SedeAmm = C_SedeC
         rrcd4("IdSedeAmm").Value = C_SedeAmm
 
-        On Error Resume Next
+        On Error GoTo Err1
 
         rrcd4("DValuta").Value = 0
         rrcd4("AValuta").Value = 0
@@ -201,7 +203,7 @@ Partial Friend Class TransfersHQCompensazioniCorr
         If IsNt(C_SedeAmm) Then C_SedeAmm = C_SedeC
         rrcd4("IdSedeAmm").Value = C_SedeAmm
 
-        On Error Resume Next
+        On Error GoTo Err1
 
         rrcd4("DValuta").Value = 0
         rrcd4("AValuta").Value = 0
@@ -217,6 +219,7 @@ Partial Friend Class TransfersHQCompensazioniCorr
         rrcd4("IsoValuta").Value = F_ValutaIso(F_ValutaReport(rrcd4("idprogettorendiconto").Value))
         rrcd4("TassoCambio").Value = (1 / F_TassoRendiconto(StringaValuta(rrcd4("IdValuta").Value), rrcd4("DataReport").Value, rrcd4("idprogettorendiconto").Value))
         rrcd4.Update()
+        cn.CommitTrans() : inTrans = False
 
 
 ' After both rows are written, the recordset is closed and the local ledger data for this
@@ -229,6 +232,7 @@ Errore1:
 
 
 Err1:
+        If inTrans Then inTrans = False : cn.RollbackTrans()
         MsgBox(Err.Description)
         Resume Errore1
 
