@@ -165,7 +165,7 @@ Module ApriDbSede
 
         ' This uses Windows authentication against the local server name, not the string read from
         ' IndirizzoServerLocal.txt.
-        S_C_Temp = "Driver=SQL Server;Server=" & Nome_ServerLocal & ";UID=;PWD=;Thrusted connection=true;"
+        S_C_Temp = "Driver=SQL Server;Server=" & Nome_ServerLocal & ";UID=;PWD=;Trusted_Connection=yes;"
         S_C_Temp = S_C_Temp & "database=CoGeDatiTemp"
 
         On Error GoTo L0
@@ -186,6 +186,8 @@ Module ApriDbSede
         Exit Function
 
 L0:
+        If rrcd0.State <> 0 Then rrcd0.Close()
+        If cn_temp.State <> 0 Then cn_temp.Close()
         MsgBox("Pay attention, please selected DataBase does not match !!!" & vbCrLf & S_C_Temp & vbCrLf & S_C_sql)
         Carica_SCTemp = False
 
@@ -313,8 +315,9 @@ L1:
 
             Else
 
+                rstTemp.Close()
                 Sql = "Select * from link_programma "
-                Sql = Sql & " where  "
+                Sql = Sql & " "
 
                 Sql = Sql & " ORDER By Id"
 
@@ -346,8 +349,9 @@ L1:
 
             Else
 
+                rstTemp.Close()
                 Sql = "Select * from link_programma "
-                Sql = Sql & " where  "
+                Sql = Sql & " "
 
                 Sql = Sql & " ORDER By Id"
 
@@ -489,7 +493,7 @@ L1:
         rrcd1.Open(Sql, cn_Aziende, 1, 2)
 
         ' Both DBname and NomeAzienda must be filled. Otherwise the application ends.
-        If Not IsNt(rrcd1.Fields("DBname").Value) And Not IsNt(rrcd1.Fields("NomeAzienda").Value) Then
+        If Not rrcd1.EOF AndAlso (Not IsNt(rrcd1.Fields("DBname").Value) And Not IsNt(rrcd1.Fields("NomeAzienda").Value)) Then
 
             Nome_Azienda = rrcd1.Fields("NomeAzienda").Value
 
@@ -1008,7 +1012,7 @@ L0:
         Stringa = Leggi_Server()
         If Not IsNt(Pos) Then
             ' Example: for "Driver=X;UID=sa;PWD=;" Pos is 9, the character at 14 is "s", Pos2 is
-            ' 16, and the result is Mid(…, 10, 6) = "UID=sa", including the key.
+            ' 16, and the result is Mid(…, 14, 2) = "sa", without the key.
             If Mid(Stringa, Pos + 5, 1) = ";" Then
                 Leggi_UID = ""
 
@@ -1017,7 +1021,7 @@ L0:
                 Pos2 = InStr(Pos + 1, Stringa, ";")
 
                 'Legge la stringa compresa tra pos e pos2 che rappresenta il l'UID
-                Leggi_UID = Mid(Stringa, Pos + 1, Pos2 - Pos - 1)
+                Leggi_UID = Mid(Stringa, Pos + 5, Pos2 - Pos - 5)
             End If
 
             Prova = Mid(Stringa, Pos + 5, 1)
@@ -1025,7 +1029,7 @@ L0:
             Stringa = Leggi_Server()
             'Cerca la posizione del parametro "UID=" 
             Pos = InStr(1, Leggi_Server(), ";UID=")
-            If Mid(Stringa, Pos + 11, 1) = ";" Then
+            If Pos = 0 OrElse Mid(Stringa, Pos + 11, 1) = ";" Then
                 Leggi_UID = ""
 
             Else
@@ -1061,19 +1065,19 @@ L0:
 
 
 
-        ' Pos + (Len - Pos) is always Len, so this looks at the last character of the whole server
-        ' string. A string ending in ";" returns "". Otherwise the result is "PWD=…", including
-        ' the key.
+        ' Pos + (Len - Pos) is always Len, so the Sql line reads the last character of the whole
+        ' server string. The test looks at the character right after "PWD=": a ";" there returns
+        ' "". Otherwise the result is the value alone, without the key.
         Sql = Mid(Leggi_Server, Pos + (Len(Leggi_Server) - Pos), 1)
 
-        If Mid(Leggi_Server, Pos + (Len(Leggi_Server) - Pos), 1) = ";" Then
+        If Pos = 0 OrElse Mid(Leggi_Server, Pos + 5, 1) = ";" Then
             Leggi_PWD = ""
         Else
             'cerca la posizione del carattere ";" successivo
             Pos2 = InStr(Pos + 1, Leggi_Server(), ";")
             'Legge la stringa compresa tra pos e pos2 che rappresenta la password
 
-            Leggi_PWD = Mid(Leggi_Server(), Pos + 1, Pos2 - Pos - 1)
+            Leggi_PWD = Mid(Leggi_Server(), Pos + 5, Pos2 - Pos - 5)
 
         End If
 
