@@ -1,7 +1,7 @@
 Module CaricaValoriControlli
     Sub CaricaCBT(ByVal Combo As Object, ByVal S_Query As String, ByVal NomeDes As String, ByVal NomeId As String, ByVal NomeDbT As String)
         ' MODULO PER CARICARE COMBO BOX ' 
-        On Error Resume Next
+        On Error GoTo EOFError
         Dim CSS As New ADODB.Connection
         ' cs is a shared connection, so whatever another routine had open on it is closed and
         ' replaced here.
@@ -35,6 +35,9 @@ Module CaricaValoriControlli
         ' Blanks the shown text after binding, so the field starts empty even though the list has
         ' rows.
         Combo.text = ""
+        Exit Sub
+EOFError:
+        MsgBox(Err.Description)
     End Sub
 
     ''' <summary>
