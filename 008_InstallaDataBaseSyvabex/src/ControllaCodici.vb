@@ -138,7 +138,7 @@ USCITA: If flag = True Then Exit Sub
 
         For I = 1 To 11
             '              CONTROLLO PER VERIFICARE CHE I PRIMI DIECI CARATTERI SIANO NUMERICI
-            If DIGIT_IVA(I) >= "A" Then flag = False : Exit For
+            If DIGIT_IVA(I) >= "A" Then DIGIT = False : Exit For
             If I = 11 Then
                 SOMMA = 0
                 I = 0
