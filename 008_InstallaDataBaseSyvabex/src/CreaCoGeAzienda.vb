@@ -8,10 +8,11 @@ Module CreaCoGeAzienda
     Dim RcdSql As New ADODB.Recordset
     Public Sub CreaDBAzienda()
         ' Errors jump to Errore, which only does Resume Next, so every failing statement is
-        ' skipped and execution carries on with the next one. Nothing is reported to the caller,
-        ' so a failed CREATE or ALTER goes unnoticed.
+        ' skipped and execution carries on with the next one. A failed ALTER is not reported to
+        ' the caller, while a failure from the table step onward leaves trovato False.
         On Error GoTo Errore
         Dim nomedb As String = "CoGeDatiAzienda"
+        Dim esito As Boolean = True
         ' ConnServer is read only after Leggi_Server has run, so this order must stay.
         sql = Leggi_Server()
         Stringa = ConnServer
@@ -208,9 +209,10 @@ Module CreaCoGeAzienda
 
             End If
 
-            ' trovato goes to True at the end even when a statement in between failed, because the
-            ' handler resumes past every error.
+            ' trovato goes to True at the end only when opening the new database and creating the
+            ' tables succeed; failed options above are still skipped by the handler.
             trovato = False
+            esito = True
             ' The 2008 branch never runs USE, so the connection may still point at master.
             ' Reopening with the database named in the string makes the tables land in
             ' CoGeDatiAzienda on every branch.
@@ -254,7 +256,7 @@ Module CreaCoGeAzienda
             sql = sql & vbCrLf & " ultimo int not null default 0)"
             Cn_Db.Execute(sql)
             Cn_Db.Close()
-            trovato = True
+            trovato = esito
         Else
             ' The database already exists. The link tables are neither created nor checked, so an
             ' existing database that lacks them stays without them.
@@ -269,6 +271,7 @@ Module CreaCoGeAzienda
 Errore:
         ' Resume Next continues after the statement that raised the error, not after the one that
         ' jumped here. Execution therefore stays in the normal flow of the method.
+        esito = False
         Resume Next
     End Sub
 
@@ -280,8 +283,9 @@ Errore:
     Public Sub CreaDBAziendaTemp()
         ' Every failing statement is skipped, with the same effect as the handler in
         ' CreaDBAzienda.
-        On Error Resume Next
+        On Error GoTo Errore
         Dim nomedb As String = "CoGeDatiAzienda"
+        Dim esito As Boolean = True
 
         ' ConnServerLocale is read only after Leggi_ServerLocal has run.
         sql = Leggi_ServerLocal()
@@ -459,6 +463,7 @@ Errore:
             End If
 
             trovato = False
+            esito = True
             Cn_Db.Close()
             'CREA la tabella dei link;
 
@@ -469,7 +474,7 @@ Errore:
             Stringa = ConnServerLocale
             Stringa = Stringa & "DATABase=CoGeDatiAzienda"
             Cn_Db.Open(Stringa)
-            On Error Resume Next
+            On Error GoTo Errore
             sql = "CREATE TABLE [link_programma] ("
             sql = sql & "  [id] [int] IDENTITY (1, 1) NOT NULL "
             sql = sql & "  ,[NomeAzienda] [varchar] (255) COLLATE Latin1_General_CI_AS NULL "
@@ -495,8 +500,8 @@ Errore:
             sql = sql & vbCrLf & " ultimo int not null default 0)"
             Cn_Db.Execute(sql)
             Cn_Db.Close()
-            ' trovato is set whether or not the CREATE TABLE statements succeeded.
-            trovato = True
+            ' trovato is True only when the CREATE TABLE statements succeeded.
+            trovato = esito
         Else
             RcdSql.Close()
             Cn_Db.Close()
@@ -504,6 +509,8 @@ Errore:
         End If
 
         Exit Sub
+Errore:
+        esito = False
         Resume Next
     End Sub
     ''' <summary>
@@ -520,10 +527,10 @@ Errore:
             On Error Resume Next
             ' A column named id in any case is not copied, so the target keeps its own identity
             ' value.
-            If LCase(rrcd1.Fields(elemento).Name) = "id" Then
+            If LCase(rrcd0.Fields(elemento).Name) = "id" Then
                 Continue For
             Else
-                For h = 0 To rrcd0.Fields.Count - 1
+                For h = 0 To rrcd1.Fields.Count - 1
                     ' The first name match wins and the search stops there. A field of rrcd0 with
                     ' no match in rrcd1 is simply dropped.
                     If LCase(rrcd1.Fields(h).Name) = LCase(rrcd0.Fields(elemento).Name) Then
