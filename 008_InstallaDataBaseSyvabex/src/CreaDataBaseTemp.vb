@@ -67,6 +67,7 @@ Module CreaDataBaseTemp
         Dim kk As Double
         Dim i As Double
 
+        Stringa = ""
         myconnection.Open(Leggi_ServerLocal)
         ' Ordering by dbid desc makes the first row the most recently created database. Its folder
         ' is taken as the default place for new files.
@@ -138,6 +139,7 @@ errori:
 
         If Len(Stringa) < 1 Then
             MsgBox("Errore sql")
+            myconnection.Close()
             Exit Function
         End If
 
@@ -338,9 +340,9 @@ ALTER DATABASE [CogeDatiTemp] SET MULTI_USER"
             ' The check reads master.dbo.sysdatabases by full name, so it works even though the
             ' earlier USE left the connection in CogeDatiTemp. A run where this database already
             ' exists does not fail.
-            cn_temp.Execute("IF not EXISTS (SELECT name FROM master.dbo.sysdatabases WHERE name = N'CoGeDatiAzienda') " +
-                                         " CREATE DATABASE [CoGeDatiAzienda]  ON (NAME = N'CoGeDatiAzienda_dat', FILENAME = N'CoGeDatiAzienda.mdf' ,  FILEGROWTH = 10%)" +
-                                         " LOG ON (NAME = N'CoGeDatiAzienda_log', FILENAME = N'CoGeDatiAzienda.ldf' , SIZE = 2, FILEGROWTH = 10%) COLLATE Latin1_General_CI_AS")
+            cn_temp.Execute("IF not EXISTS (SELECT name FROM master.dbo.sysdatabases WHERE name = N'CoGeDatiAzienda') " &
+                                         " CREATE DATABASE [CoGeDatiAzienda]  ON (NAME = N'CoGeDatiAzienda_dat', FILENAME = N'" & IndirizzoDbSql() & "CoGeDatiAzienda.mdf' ,  FILEGROWTH = 10%)" &
+                                         " LOG ON (NAME = N'CoGeDatiAzienda_log', FILENAME = N'" & IndirizzoDbSql() & "CoGeDatiAzienda.ldf' , SIZE = 2, FILEGROWTH = 10%) COLLATE Latin1_General_CI_AS")
             On Error Resume Next
             ' These branches repeat the CogeDatiTemp option sets for CogeDatiAzienda. A change to
             ' one list should be carried over to the other, and to CreaDBTempServer.
@@ -711,9 +713,9 @@ ALTER DATABASE [CogeDatiTemp] SET MULTI_USER"
 
             ' Guarded like the local version, so an existing CoGeDatiAzienda is kept and only its
             ' options are reapplied.
-            cn_temp.Execute("IF not EXISTS (SELECT name FROM master.dbo.sysdatabases WHERE name = N'CoGeDatiAzienda') " +
-                                         " CREATE DATABASE [CoGeDatiAzienda]  ON (NAME = N'CoGeDatiAzienda_dat', FILENAME = N'CoGeDatiAzienda.mdf' ,  FILEGROWTH = 10%)" +
-                                         " LOG ON (NAME = N'CoGeDatiAzienda_log', FILENAME = N'CoGeDatiAzienda.ldf' , SIZE = 2, FILEGROWTH = 10%) COLLATE Latin1_General_CI_AS")
+            cn_temp.Execute("IF not EXISTS (SELECT name FROM master.dbo.sysdatabases WHERE name = N'CoGeDatiAzienda') " &
+                                         " CREATE DATABASE [CoGeDatiAzienda]  ON (NAME = N'CoGeDatiAzienda_dat', FILENAME = N'" & IndirizzoDbSql() & "CoGeDatiAzienda.mdf' ,  FILEGROWTH = 10%)" &
+                                         " LOG ON (NAME = N'CoGeDatiAzienda_log', FILENAME = N'" & IndirizzoDbSql() & "CoGeDatiAzienda.ldf' , SIZE = 2, FILEGROWTH = 10%) COLLATE Latin1_General_CI_AS")
             On Error Resume Next
             If VerSql = "2008" Then
 
@@ -930,7 +932,7 @@ ALTER DATABASE [CogeDatiAzienda] SET MULTI_USER"
             cn_temp.Execute(sql)
         End If
 
-        cn_temp.Close()
+        If cn_temp.State <> ADODB.ObjectStateEnum.adStateClosed Then cn_temp.Close()
 
         Exit Sub
 ' Reached only after the handler is set above. Each error shows its message and execution
