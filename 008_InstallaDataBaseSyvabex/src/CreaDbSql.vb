@@ -15,10 +15,11 @@ Dim nome_file As String
     ''' </summary>
     Private Sub CreaViews()
        
-        ' This runs before On Error Resume Next, so a failure here propagates to the caller.
+        ' Errors are skipped from here, so a missing StampaRicevuta does not stop the routine.
         ' Because StampaRicevuta is dropped first, it is the only view recreated with the
         ' definition below on every run. Every other CREATE fails quietly on an object that
         ' already exists and keeps the old definition.
+        On Error Resume Next
         sql = "drop view StampaRicevuta"
         cn.Execute(sql)
         ' From here errors are skipped. A rerun leaves existing tables and views as they are, and
@@ -532,7 +533,7 @@ Dim nome_file As String
         sql = sql & " FROM partitadoppia "
         sql = sql & " where partitadoppia.IDConto =  ONG_1.IDConto "
         sql = sql & " and "
-        datae = DateSerial(Year(DataV(0)), Month(DataV(i)), Day(DataV(i)))
+        datae = DateSerial(Year(DataV(0)), Month(DataV(0)), Day(DataV(0)))
         sql = sql & " datareport between " & StringaData(datae) & " and " & StringaData(DataV(12))
         sql = sql & " )  AS BudgetRealizzato"
         sql = sql & " FROM  ONG_1  "
@@ -903,6 +904,7 @@ Dim nome_file As String
         ' is pasted into both N'...' literals and [...] identifiers below; such a name returns
         ' without creating anything and without an error.
         If InStr(DBnameNew, "'") > 0 Or InStr(DBnameNew, "]") > 0 Then Exit Sub
+        Dim Riprova As Boolean
         On Error Resume Next
 
         On Error GoTo Err_Rtn
@@ -1071,6 +1073,8 @@ Inizio:
         Exit Sub
 
 Err_Rtn:
+        If Riprova Then Err.Raise(Err.Number, Err.Source, Err.Description)
+        Riprova = True
         cn.Close()
         Resume Inizio
 
