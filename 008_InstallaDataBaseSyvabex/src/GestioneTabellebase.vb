@@ -21,9 +21,12 @@ Module GestioneTabelleBase
                 ' Selects the row with id i; EOF means it does not exist yet. The keyset cursor
                 ' with pessimistic lock lets that row be edited or added in place.
                 .Open("select * from tipoanagrafica where Idtipoanagrafica = " & i, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-                ' AddNew leaves Idtipoanagrafica unset, so a new row's id comes from the table,
-                ' not from i.
-                If .EOF Then .AddNew()
+                ' A new row is given Idtipoanagrafica = i, so its id comes from i, not from the
+                ' table.
+                If .EOF Then
+                    .AddNew()
+                    .Fields("Idtipoanagrafica").Value = i
+                End If
                 Select Case i
                     Case 1
                         .Fields("tipoanagrafe").Value = "Cliente"
