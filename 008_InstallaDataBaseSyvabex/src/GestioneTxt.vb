@@ -24,6 +24,8 @@ Module GestioneTxt
         End If
         rs_master.Close()
         rs_master = Nothing
+        db_master.Close()
+        db_master = Nothing
 
         ' Walks forward to the last backslash. A path with no backslash is returned whole.
         If IsNt(InStr(1, F_IndirizzoMdfMaster, "\")) = False Then
