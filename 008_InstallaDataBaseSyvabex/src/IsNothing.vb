@@ -59,6 +59,7 @@ Module IsNothing
 
             Case "InternalField"
                 IsNt = IsNtDCombo(varToTest)
+                Return IsNt
                 If varToTest Then
                     IsNt = False
                     Return IsNt
