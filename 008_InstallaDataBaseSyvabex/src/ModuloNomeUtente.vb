@@ -13,8 +13,9 @@ Module ModuloNomeUtente
         NomeUtente1 = Space(255)
         cVar = ""
         nLrgBfr = 255
-        WNetGetUserA(cVar, NomeUtente1, nLrgBfr)
+        If WNetGetUserA(cVar, NomeUtente1, nLrgBfr) <> 0 Then Return ""
         ' Keeps the name up to the terminating Chr(0).
+        If InStr(NomeUtente1, Chr(0)) = 0 Then Return RTrim(NomeUtente1)
         NomeUtente = Left(NomeUtente1, InStr(NomeUtente1, Chr(0)) - 1)
     End Function
 End Module
