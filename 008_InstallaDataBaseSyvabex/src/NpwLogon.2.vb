@@ -199,14 +199,14 @@ Partial Friend Class NpwLogon
         sql = sql & " [Emetti] bit NOT NULL default 0" & vbCrLf
         cn.Execute(sql)
 
-        ' Riba and Presentata are dropped here and added again below, so afterwards every existing
-        ' row has both set to 0 and the earlier values are gone.
-        sql = "ALTER TABLE ClientiCrediti drop column"
+        ' Riba and Presentata, when present, get a default of 0 here and keep their values; when
+        ' missing they are added below.
+        sql = "ALTER TABLE ClientiCrediti ADD DEFAULT 0 FOR"
         sql = sql & "      Riba "
         cn.Execute(sql)
 
 
-        sql = "ALTER TABLE ClientiCrediti drop column"
+        sql = "ALTER TABLE ClientiCrediti ADD DEFAULT 0 FOR"
         sql = sql & "      Presentata "
         cn.Execute(sql)
 
@@ -295,7 +295,7 @@ Partial Friend Class NpwLogon
         ' ClientiCrediti for the whole copy.
         sql = "IF EXISTS(SELECT * FROM ClientiCrediti)"
         sql = sql & "  EXEC('INSERT INTO Tmp_ClientiCrediti (IdDebito, IDFornitore, DataEmissione, ImportoDebito, Descrizione, IdPagamento, IDBanca, idProgettoRendiconto, idTransazione, idsede, DataRegistrazione, numerofattura, riba,Presentata, Bloccata)"
-        sql = sql & "  SELECT IdDebito, IDFornitore, DataEmissione, ImportoDebito, Descrizione, IdPagamento, IDBanca, idProgettoRendiconto, idTransazione, idsede, DataRegistrazione, numerofattura, riba, Presentata,Bloccata FROM ClientiCrediti (HOLDLOCK TABLOCKX)')"
+        sql = sql & "  SELECT IdDebito, IDFornitore, DataEmissione, ImportoDebito, Descrizione, IdPagamento, IDBanca, idProgettoRendiconto, idTransazione, idsede, DataRegistrazione, numerofattura, ISNULL(riba, 0), ISNULL(Presentata, 0), ISNULL(Bloccata, 0) FROM ClientiCrediti (HOLDLOCK TABLOCKX)')"
         cn.Execute(sql)
 
         sql = "SET IDENTITY_INSERT Tmp_ClientiCrediti OFF"
@@ -435,8 +435,8 @@ Partial Friend Class NpwLogon
         sql = sql & " IdContatto int NULL,"
         sql = sql & " NumeroFattura nvarchar(50) NULL,"
         sql = sql & " DataFattura smalldatetime NULL,"
-        sql = sql & " NRrate smallint NOT NULL default 0,"
-        sql = sql & " RataNr smallint NOT NULL default 0,"
+        sql = sql & " NRrate smallint NOT NULL,"
+        sql = sql & " RataNr smallint NOT NULL,"
         sql = sql & " DataEmissione smalldatetime NULL,"
         sql = sql & " DataPresentazione smalldatetime NULL,"
         sql = sql & " DataScadenza smalldatetime NULL,"
