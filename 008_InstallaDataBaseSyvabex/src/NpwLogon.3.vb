@@ -11,7 +11,7 @@ Partial Friend Class NpwLogon
     ''' Returns the local site's idsede, or "0" when Sede has no rows.
     ''' </summary>
     Public Function Id_SedeLocale() As String
-        On Error Resume Next
+        On Error GoTo 0
         Dim Tabella As ADODB.Recordset
         Dim Id As String
 
