@@ -26,7 +26,10 @@ Partial Friend Class NpwLogon
         ' these attributes.
         created = SQLConfigDataSourceW(IntPtr.Zero, RequestFlags.ODBC_ADD_DSN, "SQL Server", connectstring)
         If Not created Then
+            MessageBox.Show("Failed to create ODBC data source!!")
+            Exit Function
         End If
+        CreateDSN = True
     End Function
 
     Private Function UpdateDSN(ByVal NomeDsn As String, Server_Name As String, ByVal NomedataB As String) As Boolean
@@ -52,6 +55,7 @@ Partial Friend Class NpwLogon
             MessageBox.Show("Failed to update ODBC data source!!")
             Exit Function
         End If
+        UpdateDSN = True
     End Function
 
     Private Sub CmdCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdCancel.Click
