@@ -282,6 +282,7 @@ Home:
 		End If
 		If Not IsNt(C_server) Then
 			If Not IsNt(ConnServerLocale) Then
+				On Error Resume Next
 				sql = "Select Id, Indirizzo, NomeServer from IndirizziServers " & " where id = " & C_server
 				Apri_SCTemp()
 
@@ -470,7 +471,7 @@ Home:
 		Sconnect = Sconnect & "Server=" & TXTServer.Text & ";"
 		Sconnect = Sconnect & "UID=" & ";"
 		Sconnect = Sconnect & "PWD=" & ";"
-		Dim Trusted_Connection As String = "Thrusted connection=true;"
+		Dim Trusted_Connection As String = "Trusted_Connection=yes;"
 		Sconnect = Sconnect & Trusted_Connection
 
 		On Error GoTo Home
@@ -520,7 +521,7 @@ Home:
 		Sconnect = Sconnect & "Server=" & TXTServerLocale.Text & ";"
 		Sconnect = Sconnect & "UID=" & ";"
 		Sconnect = Sconnect & "PWD=" & ";"
-		Dim Trusted_Connection As String = "Thrusted connection=true;"
+		Dim Trusted_Connection As String = "Trusted_Connection=yes;"
 		Sconnect = Sconnect & Trusted_Connection
 
 		On Error GoTo Home
