@@ -370,8 +370,8 @@ ErrorHandlerserv:
             TXTServerLocale.ReadOnly = False
             TXTServer.BackColor = System.Drawing.SystemColors.Window
             TXTServerLocale.BackColor = System.Drawing.SystemColors.Window
-            TXTServer.Text = CompName & "\SQLEXPRESS"
-            TXTServerLocale.Text = CompName & "\SQLEXPRESS"
+            TXTServer.Text = NomePc & "\SQLEXPRESS"
+            TXTServerLocale.Text = NomePc & "\SQLEXPRESS"
             TXTServer.Focus()
             Exit Sub
         End If
@@ -387,7 +387,7 @@ ErrorHandlerserv:
             TXTServerLocale.ReadOnly = False
             TXTServer.BackColor = System.Drawing.SystemColors.Window
             TXTServerLocale.BackColor = System.Drawing.SystemColors.Window
-            TXTServerLocale.Text = CompName & "\SQLEXPRESS"
+            TXTServerLocale.Text = NomePc & "\SQLEXPRESS"
             TXTServerLocale.Focus()
             Exit Sub
         End If
