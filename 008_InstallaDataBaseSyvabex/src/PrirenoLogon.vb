@@ -43,7 +43,7 @@ Partial Friend Class NpwLogon
         End If
 
         ' Option Compare is not set, so Like is case-sensitive here.
-        If NomeDataBase Like "CogeDati" Or NomeDataBase Like "*archivio*" Then
+        If newDatabase.Text Like "CogeDati" Or newDatabase.Text Like "*archivio*" Then
             MsgBox("Wrong database name !!!!!")
             newDatabase.Text = ""
             newDatabase.Focus()
@@ -142,9 +142,9 @@ Partial Friend Class NpwLogon
         cn.Open(Sconnect)
         cn.Close()
 
-        ' Opening the named database is the existence test: if it fails, the Ricrea handler skips
-        ' the central-office check and the replace prompt and goes straight to restoring.
-        On Error GoTo Ricrea
+        ' Opening the named database is the existence test: if it fails, the handler resumes at Ricrea,
+        ' skipping the central-office check and the replace prompt and going straight to restoring.
+        On Error GoTo DbNonTrovato
 
         ' The base connection string must end with a separator for this key to parse.
         Sconnect = Sconnect & "database=" & newDatabase.Text
@@ -191,6 +191,7 @@ Partial Friend Class NpwLogon
         cn_temp.Close()
 
 Ricrea:
+        On Error GoTo MENSAJE
 
         Sconnect = ConnTempServerRemoto
 
@@ -282,7 +283,7 @@ Ricrea:
         cn.Open(Sconnect)
         NomeDataBase = newDatabase.Text
         On Error Resume Next
-        ' An error in the drop below jumps back to FirstCreation and runs the drop again.
+        ' An error in the drop below is reported and stops the installation.
         On Error GoTo SndCreation
 
         Dim DirOrigine As String
@@ -337,7 +338,9 @@ FirstCreation:
 
         ' The procedure is dropped right after it runs, so the next restore can create it under
         ' the same name.
+        On Error GoTo RestoreFallito
         cn.Execute(Sql)
+        On Error GoTo MENSAJE
 
         Sql = "drop procedure LoadDbBackupAsDatabase"
         cn.Execute(Sql)
@@ -428,7 +431,7 @@ FirstCreation:
 
         ApriDbSede.Apri_SCTemp()
 
-        rrcd1.Open("select * from UltimoServerAperto where ID = 1", cn_temp, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+        rrcd1.Open("select * from UltimoServerAperto where ID = " & C_server, cn_temp, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
         If rrcd1.EOF = True Then
             rrcd1.AddNew()
@@ -478,9 +481,8 @@ PortaTmp:
 
             Stringa = ConnTempServerRemoto & "database=" & "cogedatiazienda"
             cnsede.Open(Stringa)
-            ' LIKE lets "%" or "_" in the name match other rows, and only the first match is
-            ' updated.
-            Sql = " select * from link_programma where dbname like '" & Replace(newDatabase.Text, "'", "''") & "'"
+            ' An exact match selects only the row of this database.
+            Sql = " select * from link_programma where dbname = '" & Replace(newDatabase.Text, "'", "''") & "'"
             rrcd1.Open(Sql, cnsede, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
             On Error GoTo MENSAJE
@@ -548,13 +550,28 @@ Connessione_fallita:
         Exit Sub
 
 SndCreation:
-        Resume FirstCreation
+        MsgBox(Err.Description)
+        cn.Close()
+        Exit Sub
+
+DbNonTrovato:
+        Resume Ricrea
+
+RestoreFallito:
+        MsgBox(Err.Description)
+        Resume FineRestoreFallito
 
 Manca_Coge_Mdb:
         ' The failing SQL is saved to a file, then the step after it still runs.
         MsgBox(Err.Description)
         SalvaInTxtComando(Sql)
         Resume Next
+
+FineRestoreFallito:
+        On Error Resume Next
+        cn.Execute("drop procedure LoadDbBackupAsDatabase")
+        cn.Close()
+        Exit Sub
 
 
     End Sub
