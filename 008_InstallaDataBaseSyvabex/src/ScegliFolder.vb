@@ -45,7 +45,7 @@ Module ScegliFolder
         Dim bInfo As BROWSEINFO
         bInfo.hOwner = 0
         bInfo.pidlRoot = 0
-        bInfo.pszDisplayName = ""
+        bInfo.pszDisplayName = Space$(260)
         bInfo.lpszTitle = ""
         bInfo.ulFlags = 0
         bInfo.lpfn = 0
@@ -59,6 +59,7 @@ Module ScegliFolder
         path = Space$(1024)
         pathID = SHBrowseForFolder(bInfo)
         res = SHGetPathFromIDList(pathID, path)
+        System.Runtime.InteropServices.Marshal.FreeCoTaskMem(New IntPtr(pathID))
         ' Zero res means no path was written; the result is then an empty string.
         If res Then
             ' Cuts at the Chr(0) the API writes after the path.
