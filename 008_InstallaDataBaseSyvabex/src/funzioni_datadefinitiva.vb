@@ -26,13 +26,13 @@ If Not Rc1.EOF Then
 ' ignored, so a failed read keeps the value set so far.
 If C_Reg = "A" Then
 F_DataIvaUltima = Rc1.Fields!UltimaDataAcquisti.Value
-If CDate(rrcd0.Fields!UltimaDataAcquisti.Value) < CDate(Rc1.Fields!UltimaDataAcquistir.Value) Then
+If CDate(Rc1.Fields!UltimaDataAcquisti.Value) < CDate(Rc1.Fields!UltimaDataAcquistir.Value) Then
 F_DataIvaUltima = Rc1.Fields!UltimaDataAcquistir.Value
 End If
 Else
 If C_Reg = "AR" Then
 F_DataIvaUltima = Rc1.Fields!UltimaDataAcquisti.Value
-If CDate(rrcd0.Fields!UltimaDataAcquisti.Value) < CDate(Rc1.Fields!UltimaDataAcquistir.Value) Then
+If CDate(Rc1.Fields!UltimaDataAcquisti.Value) < CDate(Rc1.Fields!UltimaDataAcquistir.Value) Then
 F_DataIvaUltima = Rc1.Fields!UltimaDataAcquistir.Value
 End If
 Else
@@ -40,19 +40,19 @@ If C_Reg = "C" Then
 If Not IsNothing.IsNt(Rc1.Fields!UltimaDataCorrispettiviV.Value) Then
 F_DataIvaUltima = Rc1.Fields!UltimaDataCorrispettiviV.Value
 End If
-If CDate(rrcd0.Fields!UltimaDataCorrispettiviV.Value) < CDate(Rc1.Fields!UltimaDataCorrispettiviR.Value) Then
+If CDate(Rc1.Fields!UltimaDataCorrispettiviV.Value) < CDate(Rc1.Fields!UltimaDataCorrispettiviR.Value) Then
 F_DataIvaUltima = Rc1.Fields!UltimaDataCorrispettiviR.Value
 End If
 Else
 If C_Reg = "V" Then
 F_DataIvaUltima = Rc1.Fields!UltimaDatavendite.Value
-If CDate(rrcd0.Fields!UltimaDatavendite.Value) < CDate(Rc1.Fields!UltimaDatavenditer.Value) Then
+If CDate(Rc1.Fields!UltimaDatavendite.Value) < CDate(Rc1.Fields!UltimaDatavenditer.Value) Then
 F_DataIvaUltima = Rc1.Fields!UltimaDatavenditer.Value
 End If
 Else
 If C_Reg = "VR" Or C_Reg = "VD" Then
 F_DataIvaUltima = Rc1.Fields!UltimaDatavendite.Value
-If CDate(rrcd0.Fields!UltimaDatavendite.Value) < CDate(Rc1.Fields!UltimaDatavenditer.Value) Then
+If CDate(Rc1.Fields!UltimaDatavendite.Value) < CDate(Rc1.Fields!UltimaDatavenditer.Value) Then
 F_DataIvaUltima = Rc1.Fields!UltimaDatavenditer.Value
 End If
 End If
@@ -809,6 +809,7 @@ On Error Resume Next
 rrcd23.Open("Select * from contatorepd", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 If rrcd23.EOF Then GoTo no_data_ini
 If Iddate > CDate(rrcd23.Fields!Iddate.Value) Then GoTo no_data_ini
+rrcd23.Close()
 DataDefinitivaLeggiNC = False
 Exit Function
 no_data_ini:
