@@ -103,7 +103,7 @@ Partial Module AgenziaDelleEntrateDati
         sql = sql & vbCrLf & " , ('CZ','Czech Republic')"
         sql = sql & vbCrLf & " , ('DK','Denmark')"
         sql = sql & vbCrLf & " , ('DJ','Djibouti')"
-        sql = sql & vbCrLf & " , ('DM','ivoiDominica')"
+        sql = sql & vbCrLf & " , ('DM','Dominica')"
         sql = sql & vbCrLf & " , ('DO','Dominican Republic')"
         sql = sql & vbCrLf & " , ('EC','Ecuador')"
         sql = sql & vbCrLf & " , ('EG','Egypt')"
