@@ -4,7 +4,7 @@ Friend Class Avvio
     Private Declare Function GetComputerName Lib "kernel32.dll" Alias "GetComputerNameA" (ByVal lpBuffer As String, ByRef nSize As Integer) As Integer
     Private retval As Integer
     Private compname As String
-    Public DataArchivia As Date = "31/12/2018"
+    Public DataArchivia As Date = #12/31/2018#
     Private Sub Avvio_Load(eventSender As Object, eventArgs As EventArgs) Handles MyBase.Load
         lblVersion.Text = F_Versione()
         NomePc = Space(255)
@@ -72,11 +72,13 @@ Friend Class Avvio
 
         cn_temp.Close()
 
+fine:
         Me.Close()
         End
 errori:
         ' Any error resumes at the statement after the one that failed, so the loop goes on to
-        ' the next database instead of stopping.
+        ' the next database instead of stopping. If the company list could not be opened, the run ends.
+        If rs IsNot Nothing AndAlso rs.State = ObjectStateEnum.adStateClosed Then Resume fine
         Resume Next
     End Sub
     Private Sub Esegui()
