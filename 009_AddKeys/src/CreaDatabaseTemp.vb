@@ -58,6 +58,7 @@ Module CreaDataBaseTemp
         Dim k1 As ADODB.Recordset
         Dim ritorno As String
         ritorno = ""
+        ApriDbSede.Stringa = ""
         On Error GoTo errore
         c1 = New ADODB.Connection
         k1 = New ADODB.Recordset
