@@ -16,29 +16,29 @@ Module Funzioni_datadefinitiva
             If Not .EOF Then
                 If C_Reg = "A" Then
                     F_DataIvaUltima = .Fields("UltimaDataAcquisti").Value
-                    If rrcd0.Fields("UltimaDataAcquisti").Value < .Fields("UltimaDataAcquistir").Value Then
+                    If .Fields("UltimaDataAcquisti").Value < .Fields("UltimaDataAcquistir").Value Then
                         F_DataIvaUltima = .Fields("UltimaDataAcquistir").Value
                     End If
                 ElseIf C_Reg = "AR" Then
                     F_DataIvaUltima = .Fields("UltimaDataAcquisti").Value
-                    If rrcd0.Fields("UltimaDataAcquisti").Value < .Fields("UltimaDataAcquistir").Value Then
+                    If .Fields("UltimaDataAcquisti").Value < .Fields("UltimaDataAcquistir").Value Then
                         F_DataIvaUltima = .Fields("UltimaDataAcquistir").Value
                     End If
                 ElseIf C_Reg = "C" Then
                     If Not IsNt(.Fields("UltimaDataCorrispettiviV").Value) Then
                         F_DataIvaUltima = .Fields("UltimaDataCorrispettiviV").Value
                     End If
-                    If rrcd0.Fields("UltimaDataCorrispettiviV").Value < .Fields("UltimaDataCorrispettiviR").Value Then
+                    If .Fields("UltimaDataCorrispettiviV").Value < .Fields("UltimaDataCorrispettiviR").Value Then
                         F_DataIvaUltima = .Fields("UltimaDataCorrispettiviR").Value
                     End If
                 ElseIf C_Reg = "V" Then
                     F_DataIvaUltima = .Fields("UltimaDatavendite").Value
-                    If rrcd0.Fields("UltimaDatavendite").Value < .Fields("UltimaDatavenditer").Value Then
+                    If .Fields("UltimaDatavendite").Value < .Fields("UltimaDatavenditer").Value Then
                         F_DataIvaUltima = .Fields("UltimaDatavenditer").Value
                     End If
                 ElseIf C_Reg = "VR" Or C_Reg = "VD" Then
                     F_DataIvaUltima = .Fields("UltimaDatavendite").Value
-                    If rrcd0.Fields("UltimaDatavendite").Value < .Fields("UltimaDatavenditer").Value Then
+                    If .Fields("UltimaDatavendite").Value < .Fields("UltimaDatavenditer").Value Then
                         F_DataIvaUltima = .Fields("UltimaDatavenditer").Value
                     End If
                 End If
@@ -586,6 +586,7 @@ ControllaAutomatico:
         On Error Resume Next
         rrcd23.Open("Select * from contatorepd", cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         If rrcd23.EOF Then GoTo ControllaAutomatico
+        If IsNt(rrcd23.Fields("iddate").Value) Then GoTo ControllaAutomatico
         If CDate(iddate) <= CDate(rrcd23.Fields("iddate").Value) Then
             On Error Resume Next
             rrcd23.Close()
