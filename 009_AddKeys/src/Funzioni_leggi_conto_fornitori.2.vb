@@ -167,7 +167,7 @@ Partial Module Funzioni_leggi_conto_fornitori
         Ssql = Ssql & " donazioniaperte.idautonumber = donazionidettagli.iddonazione"
         ' Descending order puts the highest idcontroparte among the detail rows first, and only
         ' that row is read.
-        Ssql = Ssql & " where donazioniaperte.idprogetto = " & Val(C_Donazione) & " order by idcontroparte desc"
+        Ssql = Ssql & " where donazioniaperte.idautonumber = " & Val(C_Donazione) & " order by idcontroparte desc"
         rs.Open(Ssql, cn, adOpenKeyset, adLockPessimistic)
         If Not rs.EOF Then
             If Not IsNt(rs.Fields("idcontroparte").Value) Then F_idPartner = rs.Fields("idcontroparte").Value
@@ -232,7 +232,7 @@ Partial Module Funzioni_leggi_conto_fornitori
                 Ssql = Ssql & " donazioniricevute"
                 Ssql = Ssql & " where idautonumber = " & Val(C_Donazione)
                 rs.Open(Ssql, cn, adOpenKeyset, adLockPessimistic)
-                If Not IsNt(rs.Fields("DataDonazione").Value) Then F_DataUltima = rs.Fields("DataDonazione").Value
+                If Not rs.EOF AndAlso Not IsNt(rs.Fields("DataDonazione").Value) Then F_DataUltima = rs.Fields("DataDonazione").Value
             End If
         Else
             rs.Close()
@@ -242,7 +242,7 @@ Partial Module Funzioni_leggi_conto_fornitori
             Ssql = Ssql & " donazioniricevute"
             Ssql = Ssql & " where idautonumber = " & Val(C_Donazione)
             rs.Open(Ssql, cn, adOpenKeyset, adLockPessimistic)
-            If Not IsNt(rs.Fields("DataDonazione").Value) Then F_DataUltima = rs.Fields("DataDonazione").Value
+            If Not rs.EOF AndAlso Not IsNt(rs.Fields("DataDonazione").Value) Then F_DataUltima = rs.Fields("DataDonazione").Value
         End If
         rs.Close()
         rs = Nothing
