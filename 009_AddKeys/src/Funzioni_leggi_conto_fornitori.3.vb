@@ -153,8 +153,8 @@ Partial Module Funzioni_leggi_conto_fornitori
     End Function
     ''' <summary>
     ''' Same two-pass total as F_Invii, except the full-period pass adds dono to donazione. The
-    ''' prorated pass uses donazione only and selects by datafine before the value from
-    ''' MinoreStringaData.
+    ''' prorated pass uses donazione only and selects rows starting before Iddate whose datafine is
+    ''' on or after Iddate and before the value from MinoreStringaData.
     ''' </summary>
     Public Function F_InviiTotale(ByRef idRigaDonazione, ByRef Iddate, ByRef IdFine) As Decimal
         Dim Mesi As Integer
@@ -200,6 +200,12 @@ Partial Module Funzioni_leggi_conto_fornitori
         sqll = sqll & " where "
         sqll = sqll & " idDonazione = " & NumeroSql(idRigaDonazione)
         sqll = sqll & "  and"
+        sqll = sqll & " DataInizio < "
+        sqll = sqll & StringaData(Iddate)
+        sqll = sqll & " and"
+        sqll = sqll & " datafine >= "
+        sqll = sqll & StringaData(Iddate)
+        sqll = sqll & " and"
         sqll = sqll & " datafine < "
         sqll = sqll & MinoreStringaData(IdFine)
         sqll = sqll & " group by DataInizio, datafine "
@@ -372,13 +378,13 @@ errori:
             ' added wildcards here, so the match is on the whole trimmed value.
             If Not IsNt(nome) Then Ssql = Ssql & " nome like  '" & Replace(Trim(nome), "'", "''") & "'"
             If Not IsNt(cognome) Then
-                Ssql = Ssql & " and   "
+                If Not IsNt(nome) Then Ssql = Ssql & " and   "
                 Ssql = Ssql & " cognome like  '" & Replace(Trim(cognome), "'", "''") & "'"
             End If
             Ssql = Ssql & ") Or ("
             If Not IsNt(cognome) Then Ssql = Ssql & " nome like  '" & Replace(Trim(cognome), "'", "''") & "'"
             If Not IsNt(nome) Then
-                Ssql = Ssql & " and   "
+                If Not IsNt(cognome) Then Ssql = Ssql & " and   "
                 Ssql = Ssql & " cognome like  '" & Replace(Trim(nome), "'", "''") & "'"
             End If
             Ssql = Ssql & ")"
