@@ -22,7 +22,7 @@ Partial Module Funzioni_leggi_conto_fornitori
             If IsNt(rsR.Fields("DataReport").Value) = False Then
                 ' The report date wins only when it is strictly earlier. For example, transaction
                 ' 2023-03-01 and report 2023-01-15 give 2023-01-15.
-                If CDate(rsR.Fields("DataReport").Value) < CDate(rsR.Fields("DataRegistrazione").Value) Then
+                If IsNt(rsR.Fields("DataRegistrazione").Value) = True OrElse CDate(rsR.Fields("DataReport").Value) < CDate(rsR.Fields("DataRegistrazione").Value) Then
                     DataMinProgetto = rsR.Fields("DataReport").Value
                 End If
             End If
@@ -40,7 +40,7 @@ Partial Module Funzioni_leggi_conto_fornitori
                 DataMinProgetto = rsR.Fields("DataRegistrazione").Value
             End If
             If IsNt(rsR.Fields("DataReport").Value) = False Then
-                If CDate(rsR.Fields("DataReport").Value) < CDate(rsR.Fields("DataRegistrazione").Value) Then
+                If IsNt(rsR.Fields("DataRegistrazione").Value) = True OrElse CDate(rsR.Fields("DataReport").Value) < CDate(rsR.Fields("DataRegistrazione").Value) Then
                     DataMinProgetto = rsR.Fields("DataReport").Value
                 End If
             End If
@@ -84,7 +84,7 @@ Partial Module Funzioni_leggi_conto_fornitori
             If IsNt(rs.Fields("DataReport").Value) = False Then
                 ' The report minimum is compared with the value kept from the first query, so the
                 ' first query has to run before this one.
-                If CDate(rs.Fields("DataReport").Value) < DataMinimaProgetto Then
+                If DataMinimaProgetto = Date.MinValue OrElse CDate(rs.Fields("DataReport").Value) < DataMinimaProgetto Then
                     DataMinimaProgetto = rs.Fields("DataReport").Value
 
                 End If
@@ -226,7 +226,7 @@ Partial Module Funzioni_leggi_conto_fornitori
                     DataMinimaGruppo = rs.Fields("DataRegistrazione").Value
                 End If
                 If IsNt(rs.Fields("DataReport").Value) = False Then
-                    If CDate(rs.Fields("DataReport").Value) < CDate(rs.Fields("DataRegistrazione").Value) Then
+                    If IsNt(rs.Fields("DataRegistrazione").Value) = True OrElse CDate(rs.Fields("DataReport").Value) < CDate(rs.Fields("DataRegistrazione").Value) Then
                         DataMinimaGruppo = rs.Fields("DataReport").Value
                     End If
                 End If
@@ -250,7 +250,7 @@ Partial Module Funzioni_leggi_conto_fornitori
                     DataMinimaGruppo = rs.Fields("DataRegistrazione").Value
                 End If
                 If IsNt(rs.Fields("DataReport").Value) = False Then
-                    If CDate(rs.Fields("DataReport").Value) < CDate(rs.Fields("DataRegistrazione").Value) Then
+                    If IsNt(rs.Fields("DataRegistrazione").Value) = True OrElse CDate(rs.Fields("DataReport").Value) < CDate(rs.Fields("DataRegistrazione").Value) Then
                         DataMinimaGruppo = rs.Fields("DataReport").Value
                     End If
                 End If
@@ -505,7 +505,7 @@ Partial Module Funzioni_leggi_conto_fornitori
 
         rs.Open("select * from gruppicoge where idgruppo = " & IdGruppo, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         If rs.EOF = False Then
-            If IsNt(rs.Fields("Idmastro").Value) = False Then
+            If IsNt(rs.Fields("IdMacro").Value) = False Then
                 If rs.Fields("IdMacro").Value = 1 Or rs.Fields("IdMacro").Value = 4 Or rs.Fields("IdMacro").Value > 4 Then
                     GruppoEconomico = True
                 End If
