@@ -139,7 +139,7 @@ Partial Module Funzioni_leggi_conto_fornitori
         Dim rs As New ADODB.Recordset
         sqll = "select idstato from elencosedi where idsede = " & Id_sedeGlobale
         rs.Open(sqll, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-        If rs.EOF = False And IsNt(rs!IdStato.value) = False Then
+        If rs.EOF = False AndAlso IsNt(rs!IdStato.value) = False Then
             Id_StatoGlobale = rs!IdStato.value
         End If
         rs.Close()
@@ -411,7 +411,7 @@ pinco0:
         ' to 2.
         Ssql = "Select * from TipoAnagrafica where IdTipoAnagrafica = " & F_IdTipoAnagrafica(idContatto)
         rs.Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-        If rs.EOF = False And IsNt(rs!idconto.value) = False Then
+        If rs.EOF = False AndAlso IsNt(rs!idconto.value) = False Then
             IdContoRiLeggi = rs!idconto.value
         Else
             IdContoRiLeggi = 0
@@ -430,7 +430,7 @@ pinco0:
         rs2.Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If rs2.EOF = False Then
 
-            IdContoRiLeggi_1 = rs2!idconto1.value
+            If IsNt(rs2!idconto1.value) = False Then IdContoRiLeggi_1 = rs2!idconto1.value
         End If
         rs2.Close()
     End Function
