@@ -149,7 +149,7 @@ Partial Module Funzioni_leggi_conto_fornitori
         AperturaPatrimoniale = 0
         sqll = " select * from tabellacontiutili where id = 1"
         rs.Open(sqll, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-        If Not IsNt(rs("idconto").Value) Then
+        If Not rs.EOF Then
             If Not IsNt(rs("idconto").Value) Then
                 AperturaPatrimoniale = rs("idconto").Value
             End If
@@ -293,7 +293,7 @@ Partial Module Funzioni_leggi_conto_fornitori
         rs.Open("SELECT  * From TabellaContiUtili where id = 6 ", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If Not rs.EOF Then
             rs.MoveFirst()
-            Id_ContoAperturaMagazzinoIniziale = rs("idconto").Value
+            If Not IsNt(rs("idconto").Value) Then Id_ContoAperturaMagazzinoIniziale = rs("idconto").Value
         End If
         rs.Close()
     End Function
