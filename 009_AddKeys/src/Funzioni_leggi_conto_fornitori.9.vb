@@ -176,8 +176,7 @@ Partial Module Funzioni_leggi_conto_fornitori
         SN = 0
         SS = Badge
 
-        ' After the error number is shown, execution resumes at the next statement, so later steps
-        ' still run.
+        ' After the error number is shown, the function returns "" and no later steps run.
         On Error GoTo errori
         contatore.Open("select max(badge) as Massimo from contatti where badge like '" & Replace(Badge, "'", "''") & "%' order by massimo desc", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         Dim MessBadge As String = ""
@@ -214,7 +213,6 @@ Partial Module Funzioni_leggi_conto_fornitori
 errori:
         MsgBox(Err.Number)
         F_NewBadgeTemp = ""
-        Resume Next
     End Function
     Private Function F_BadgeOk(ByVal C_Temcs As String, ByVal SSS As String) As Boolean
         F_BadgeOk = False
