@@ -206,14 +206,17 @@ L0:
             ' check below turns into the year's first number.
             .Open("select max(NrRicevuta) as Numero from donazioniincassi where year(datadonazione) = " & Anno,
            cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+            If Err.Number <> 0 Then Exit Function
 
             If .EOF Then
                 F_NumeroRicevuta = Anno * 1000000 + 1
+                .Close()
                 Exit Function
             End If
 
             If IsNt(.Fields!numero.Value) = True Then
                 F_NumeroRicevuta = Anno * 1000000 + 1
+                .Close()
                 Exit Function
             End If
             F_NumeroRicevuta = .Fields!numero.Value + 1
