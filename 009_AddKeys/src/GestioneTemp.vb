@@ -1,8 +1,8 @@
 Module GestioneTemp
     Public Sub Apri_Temp()
 
-' A failed open of CoGeDatiTemp resumes here, so the whole sequence repeats until that open
-' succeeds.
+' A failed open of CoGeDatiTemp ends the routine and leaves the connection
+' closed.
 retryApertura:
         S_C_Temp = ConnServerLocale
         On Error Resume Next
@@ -19,7 +19,7 @@ retryApertura:
         Exit Sub
 errorApertura:
         On Error GoTo ignoraErrore
-        Resume retryApertura
+        Exit Sub
 ignoraErrore:
         Resume Next
 
@@ -50,7 +50,7 @@ retryApertura:
         Exit Sub
 errorApertura:
         On Error GoTo ignoraErrore
-        Resume retryApertura
+        Exit Sub
 ignoraErrore:
         Resume Next
 
