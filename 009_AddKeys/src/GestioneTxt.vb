@@ -26,6 +26,8 @@ Module GestioneTxt
         End If
         rsDatabase.Close()
         rsDatabase = Nothing
+        miocnnMaster.Close()
+        miocnnMaster = Nothing
 
 
         If Not IsNt(InStr(1, F_IndirizzoMdfMaster, "\")) Then
@@ -64,6 +66,7 @@ Module GestioneTxt
 
         ' The existing file is deleted first, so the file holds just this line.
         If Dir$(Percorso) <> "" Then Kill(Percorso)
+        On Error GoTo 0
         objStreamWriter = New StreamWriter(Percorso)
         objStreamWriter.WriteLine(Riga)
 
