@@ -441,13 +441,15 @@ L0:
                     ' closes the recordset.
                     On Error GoTo L0
                     rrcd1.MoveNext()
+                Else
                     Idprogetto = rrcd1.Fields("idprogetto").Value
+                    rrcd1.MoveNext()
                 End If
-                Idprogetto = rrcd1.Fields("idprogetto").Value
-                rrcd1.MoveNext()
             End While
         End If
 L0:
+        On Error GoTo -1
+        On Error Resume Next
         rrcd1.Close()
         ' The schema changes that follow go back to skipping failures, because each ALTER fails on
         ' a database that already has the column.
@@ -649,7 +651,7 @@ L0:
     ''' given explicitly.
     ''' </summary>
     Private Sub AbilitaTabPd2()
-        cn.Execute("DROP TABLE AbilitaTabs")
+        cn.Execute("IF Exists (select  TABLE_NAME FROM INFORMATION_SCHEMA.TABLES where TABLE_NAME ='AbilitaTabs') DROP TABLE AbilitaTabs")
         ' Nform and TabName allow 12 characters and the language columns allow 100. A longer value
         ' in any row makes the whole insert fail, because all the rows go in one statement.
         sql = " IF NOT Exists (select  TABLE_NAME FROM INFORMATION_SCHEMA.TABLES where TABLE_NAME ='AbilitaTabs') Create Table AbilitaTabs"
