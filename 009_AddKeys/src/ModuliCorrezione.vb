@@ -84,6 +84,7 @@ L0:
         sql += vbCrLf & "ORDER BY TABLE_TYPE,TABLE_NAME"
 
         rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+        If rrcd1.State <> ADODB.ObjectStateEnum.adStateOpen Then Exit Sub
 
         Do While Not rrcd1.EOF
             Dim myTable As String
