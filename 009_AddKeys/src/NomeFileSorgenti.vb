@@ -10,6 +10,7 @@ Module NomeFileSorgenti
     Public Function Leggi_Backup() As String
         Leggi_Backup = ""
 
+        lineoftext = ""
         On Error Resume Next
         ' True lets the reader detect the file's encoding from a byte order mark.
         objStreamReader = New StreamReader("C:\coge\DirectoryBackup.txt", True)
@@ -28,6 +29,7 @@ Module NomeFileSorgenti
     ''' </summary>
     Public Sub NomeDirectoryDati(ByRef NAME As String)
 
+        lineoftext = ""
         On Error Resume Next
         objStreamReader = New StreamReader("C:\coge\IndirizzoServerCoge.txt", True)
 
