@@ -73,7 +73,7 @@ Open_File:
             End If
         End With
         On Error GoTo err_Open
-        CD.ShowDialog()
+        If CD.ShowDialog() <> DialogResult.OK Then GoTo err_Open
 
         Filename = CD.FileName
         LoadTxtControl = True
