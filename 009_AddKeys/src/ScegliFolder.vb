@@ -69,6 +69,7 @@ Module ScegliFolder
         dwIL = SHBrowseForFolder(BI)
 
         x = SHGetPathFromIDList(dwIL, szPath)
+        System.Runtime.InteropServices.Marshal.FreeCoTaskMem(New IntPtr(dwIL))
 
         If x Then
             BrowseFolder = Left(szPath, InStr(szPath, vbNullChar) - 1)
