@@ -5,7 +5,7 @@ Module VerDb
     ''' sysdatabases is read.
     ''' </summary>
     Public Function IndirizzoDbSql() As String
-        ' Any error resumes at the next statement, so a failed step does not stop the function.
+        ' Any error stops the function and returns an empty string.
         On Error GoTo errore
         Dim Cn_db As New ADODB.Connection
         Dim RcdSql As New ADODB.Recordset
@@ -66,7 +66,7 @@ Module VerDb
 
         Exit Function
 errore:
-        Resume Next
+        IndirizzoDbSql = ""
 
     End Function
     ''' <summary>
@@ -96,7 +96,9 @@ errore:
         Cn_Db.Close()
         Exit Function
 errore:
-        Resume Next
+        VerificaAttachDB = False
+        If RcdSql.State <> ADODB.ObjectStateEnum.adStateClosed Then RcdSql.Close()
+        If Cn_Db.State <> ADODB.ObjectStateEnum.adStateClosed Then Cn_Db.Close()
     End Function
     ''' <summary>
     ''' True when a registered database has Indirizzo as its primary file path. There is no error
@@ -206,6 +208,7 @@ errore:
         CreaDbToAttach = True
         Exit Function
 errore:
+        If Cn_Db.State <> ADODB.ObjectStateEnum.adStateClosed Then Cn_Db.Close()
         Exit Function
     End Function
     ''' <summary>
@@ -242,7 +245,7 @@ errore:
         Cn_Db.Execute(sql)
         On Error GoTo errore
         ' SIZE = 2 is in megabytes, the default unit.
-        sql = "CREATE DATABASE [" & NomeSql(nome) & "]  ON (NAME = N'" & TestoSql(nome) & "', FILENAME = N'C:\temporaneo.mdf' ,  FILEGROWTH = 10%) LOG ON (NAME = N'" & TestoSql(nome) & "', FILENAME = N'" & TestoSql(ss) & "' , SIZE = 2, FILEGROWTH = 10%)"
+        sql = "CREATE DATABASE [" & NomeSql(nome) & "]  ON (NAME = N'" & TestoSql(nome) & "', FILENAME = N'C:\temporaneo.mdf' ,  FILEGROWTH = 10%) LOG ON (NAME = N'" & TestoSql(nome) & "_log', FILENAME = N'" & TestoSql(ss) & "' , SIZE = 2, FILEGROWTH = 10%)"
         Cn_Db.Execute(sql)
         Cn_Db.Close()
 
@@ -252,7 +255,7 @@ errore:
 errore:
         AlterDbToAttach = False
 
-        Cn_Db.Close()
+        If Cn_Db.State <> ADODB.ObjectStateEnum.adStateClosed Then Cn_Db.Close()
 
     End Function
 
