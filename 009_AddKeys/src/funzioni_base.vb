@@ -195,7 +195,7 @@ VaiOut:
             Case Is < 10000 : Lung = 4
             Case Is < 100000 : Lung = 5
             Case Is < 1000000 : Lung = 6
-            Case Else
+            Case Else : Lung = CStr(IntNum).Length
         End Select
 
         ' Controllo errori 
@@ -401,6 +401,7 @@ Falso:
         Exit Function
 Falso:
         TrovaTempVIEW = False
+        CntFnx2.Close()
 
     End Function
     Public Function TrovaTabella(ByRef TblOutput As String) As Boolean
@@ -445,6 +446,7 @@ Falso:
         Exit Function
 Falso:
         TrovaTabellaEsterna = False
+        CntFnx2.Close()
 
     End Function
     Public Function TrovaTabellaSqlTemp(ByRef TblOutput As String, Optional ByRef NomeFile As String = "") As Boolean
@@ -471,6 +473,7 @@ Falso:
 Falso:
 
         TrovaTabellaSqlTemp = False
+        CntFnx2.Close()
 
     End Function
     Public Function TrovaTabellaArchivio(ByRef TblOutput As String, Optional ByRef NomeFile As String = "") As Boolean
@@ -499,6 +502,7 @@ Falso:
 Falso:
 
         TrovaTabellaArchivio = False
+        CntFnx2.Close()
 
 
     End Function
