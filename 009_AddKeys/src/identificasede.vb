@@ -1,6 +1,6 @@
 Module identificasede
     Public Function IdSedeGlobal() As String
-        On Error Resume Next
+        On Error GoTo errori
 Ancora:
         TblInput = "Select * from Sede"
         Dim contatore As New ADODB.Recordset
@@ -12,14 +12,14 @@ Ancora:
         IdSedeGlobal = contatore.Fields("città").Value
         C_SedeCompetenza = Id_sedeGlobale
         contatore.Close()
-        ' A null idsede jumps back and reads the table again.
-        If IsNt(Id_sedeGlobale) Then GoTo Ancora
+        ' A null idsede shows the missing-branch message and returns "".
+        If IsNt(Id_sedeGlobale) Then GoTo errori
         Exit Function
 
 errori:
         MsgBox(Err.Description)
         MsgBox(S_MancaSede, vbExclamation)
-        contatore.Close()
+        If contatore.State = ADODB.ObjectStateEnum.adStateOpen Then contatore.Close()
         IdSedeGlobal = ""
     End Function
 
