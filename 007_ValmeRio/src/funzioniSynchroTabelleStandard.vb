@@ -123,10 +123,11 @@ Module funzioniSynchroTabelleStandard
             cn_Synchro.Execute("UPDATE PROGETTI Set IdWhat = 7 where IdValutaReport > 1001 AND EXISTS (SELECT IdProgetto From CambiFissi CF where idProgetto=Progetti.id and IdValutaReport= Progetti.IdValutareport)")
             cn_Synchro.Execute("UPDATE PROGETTI Set IdWhat = 5 where IdValutaReport > 1001 AND NOT EXISTS (SELECT IdProgetto From CambiFissi CF where idProgetto=Progetti.id and IdValutaReport= Progetti.IdValutareport)")
             cn_Synchro.Execute("UPDATE PROGETTI Set IdWhat =3 where IdValutaReport =1001 AND EXISTS (SELECT IdProgetto From Cambi CF where idProgetto=Progetti.id) and not IdWhat = 7 and not IdWhat = 1")
-            ' This runs before UseDDoc is added at 110. On a database where that column does not
-            ' exist yet, the whole UPDATE fails and is skipped, IdWhat included, until a later
-            ' run.
-            cn_Synchro.Execute("UPDATE PROGETTI Set IdWhat = 1, UseDDoc=1 where Id = 10000001 ")
+            ' These run before UseDDoc is added at 110. On a database where that column does not
+            ' exist yet, only the UseDDoc UPDATE fails and is skipped; the column's default then
+            ' gives 1.
+            cn_Synchro.Execute("UPDATE PROGETTI Set IdWhat = 1 where Id = 10000001 ")
+            cn_Synchro.Execute("UPDATE PROGETTI Set UseDDoc=1 where Id = 10000001 ")
 
         End If
         ' NOT NULL with default 1 gives existing projects 1. The UPDATEs at 112 and 113 only
