@@ -149,8 +149,10 @@ Module FunzioniSynchroTabelleStandard
             cn_Synchro.Execute("UPDATE PROGETTI Set IdWhat = 5 where IdValutaReport > 1001 AND NOT EXISTS (SELECT IdProgetto From CambiFissi CF where idProgetto=Progetti.id and IdValutaReport= Progetti.IdValutareport) AND (IdWhat =0 or IdWhat IS NULL) AND NOT Id = 10000001")
             cn_Synchro.Execute("UPDATE PROGETTI Set IdWhat = 1 where IdValutaReport =1001 AND EXISTS (SELECT IdProgetto From Cambi CF where idProgetto=Progetti.id) AND (IdWhat =0 or IdWhat IS NULL) and not IdWhat = 7 and not IdWhat = 1 AND NOT Id = 10000001")
             ' This runs after the statements that assign 7, which exclude Id 10000001. It reaches
-            ' that project whenever its IdWhat is still 0 or null.
-            cn_Synchro.Execute("UPDATE PROGETTI Set IdWhat = 1, UseDDoc=1 where Id = 10000001 AND (IdWhat =0 or IdWhat IS NULL)")
+            ' that project whenever its IdWhat is still 0 or null. UseDDoc is set apart, as the
+            ' column is added only below.
+            cn_Synchro.Execute("UPDATE PROGETTI Set UseDDoc=1 where Id = 10000001 AND (IdWhat =0 or IdWhat IS NULL)")
+            cn_Synchro.Execute("UPDATE PROGETTI Set IdWhat = 1 where Id = 10000001 AND (IdWhat =0 or IdWhat IS NULL)")
         End If
 
         sql = " ALTER TABLE progetti ADD UseDReport Bit Not NULL Default 1"
