@@ -236,11 +236,11 @@ Partial Friend Class M_RipartisciCorMR
         ' original-currency columns otherwise.
         If C_Valuta = 1001 Then
             sql = "UPDATE TempLggMR" & NomePc
-            sql = sql & vbCrLf & " SET  QuotaPR = Round((EuroDepositi-EuroPrelievi)/EuroOrigine*100,10) "
+            sql = sql & vbCrLf & " SET  QuotaPR = Round((EuroDepositi-EuroPrelievi)/NULLIF(EuroOrigine,0)*100,10) "
             cn.Execute(sql)
         Else
             sql = "UPDATE TempLggMR" & NomePc
-            sql = sql & vbCrLf & " SET  QuotaPR = Round((importoDepositi-ImportoPrelievi)/ImportoOrigine*100,10) "
+            sql = sql & vbCrLf & " SET  QuotaPR = Round((importoDepositi-ImportoPrelievi)/NULLIF(ImportoOrigine,0)*100,10) "
             cn.Execute(sql)
         End If
 
