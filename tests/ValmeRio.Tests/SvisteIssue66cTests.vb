@@ -1,0 +1,45 @@
+Imports System.Windows.Forms
+Imports Xunit
+
+''' <summary>
+''' Slips of issue 66 in Transferhq_IE (funds back from the field).
+''' </summary>
+Public Class SvisteIssue66cTests
+    Inherits Contabilita
+    Implements IClassFixture(Of Azienda)
+
+    Public Sub New(ditta As Azienda)
+        MyBase.New(ditta)
+        Azienda.Campo("VariabiliComuni", "Id_Progetto") = 0
+    End Sub
+
+    ''' <summary>300 euro come back from Nairobi's project to Nairobi's bank, with no exchange
+    ''' difference typed; gives the id of the transfer row.</summary>
+    Private Function Rientro(data As String) As Object
+        Azienda.Campo("VariabiliComuni", "Id_sede") = 0
+        Dim f = Apri("Transferhq_IE")
+        Controllo(f, "Iddate").Text = data
+        Controllo(f, "IdDataBilancio").Text = data
+        Scegli(f, "DcProgetto", 10000002)
+        Azienda.ModaliChiuse(Sub() Azienda.Evento(Controllo(f, "ComboSede"), "OnEnter", EventArgs.Empty))
+        Scegli(f, "DCBanca1", 110)
+        Scegli(f, "DataCombo3", 1001)
+        For Each campo In {"NetTransferred", "grossbirr", "received", "CambiatiInforEuro"}
+            Controllo(f, campo).Text = "300"
+        Next
+        Controllo(f, "ExchangeRate").Text = "1"
+        Clic(f, "Command1")
+        Azienda.ChiudiForm()
+        Return Azienda.Sql(Ditta.Db, "select max(id) from transfershq").Rows(0)(0)
+    End Function
+
+    ''' <summary>Transferhq_IE: with the exchange-difference box left empty the transfer keeps its
+    ''' net amount (the failing conversion left it unwritten).</summary>
+    <Fact>
+    Public Sub UnRientroSenzaDifferenzaCambiRegistraIlNetto()
+        Dim id = Rientro("16/04/2024")
+        Dim netto = Azienda.Sql(Ditta.Db, "select NetTransferred from transfershq where id = @p0", id).Rows(0)(0)
+        Assert.False(IsDBNull(netto))
+        Assert.Equal(300D, CDec(netto))
+    End Sub
+End Class
