@@ -215,9 +215,10 @@ Gest_Errori:
             cn.Execute("UPDATE PROGETTI Set IdWhat = 7 where IdValutaReport > 1001 AND EXISTS (SELECT IdProgetto From CambiFissi CF where idProgetto=Progetti.id and IdValutaReport= Progetti.IdValutareport)")
             cn.Execute("UPDATE PROGETTI Set IdWhat = 5 where IdValutaReport > 1001 AND NOT EXISTS (SELECT IdProgetto From CambiFissi CF where idProgetto=Progetti.id and IdValutaReport= Progetti.IdValutareport)")
             cn.Execute("UPDATE PROGETTI Set IdWhat = 1 where IdValutaReport =1001 AND EXISTS (SELECT IdProgetto From Cambi CF where idProgetto=Progetti.id) and not IdWhat = 7 and not IdWhat = 1")
-            ' UseDDoc is added by AggiornaApplicaDataCambio; if that has not run yet, this
-            ' statement fails and is logged.
-            cn.Execute("UPDATE PROGETTI Set IdWhat = 1, UseDDoc=1 where Id = 10000001 ")
+            ' UseDDoc is added by AggiornaApplicaDataCambio; if that has not run yet, only the
+            ' UseDDoc statement fails and is logged.
+            cn.Execute("UPDATE PROGETTI Set IdWhat = 1 where Id = 10000001 ")
+            cn.Execute("UPDATE PROGETTI Set UseDDoc=1 where Id = 10000001 ")
         End If
         Exit Sub
 Gest_Errori:
