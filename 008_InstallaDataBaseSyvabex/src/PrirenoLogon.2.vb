@@ -33,7 +33,7 @@ Partial Friend Class NpwLogon
 
 		' Like without wildcards matches the whole name, so only the exact name "CogeDati" is
 		' rejected, along with any name containing "archivio".
-		If NomeDataBase Like "CogeDati" Or NomeDataBase Like "*archivio*" Then
+		If newDatabase.Text Like "CogeDati" Or newDatabase.Text Like "*archivio*" Then
 			MsgBox("Wrong database name !!!!!")
 			newDatabase.Text = ""
 			newDatabase.Focus()
