@@ -72,8 +72,8 @@ Partial Friend Class NpwLogon
 
 			If Not IsNt(newDatabase.Text) Then
 				newDatabase.Text = Controlla_Likestringa(newDatabase.Text)
-				' Percent signs and spaces are stripped so the LIKE lookup below has no "%"
-				' wildcards and matches the typed name as a whole.
+				' Percent signs and spaces are stripped, and the lookup below matches the typed
+				' name as a whole.
 				newDatabase.Text = Replace(newDatabase.Text, "%", "")
 				newDatabase.Text = Replace(newDatabase.Text, " ", "")
 			End If
@@ -95,7 +95,7 @@ Partial Friend Class NpwLogon
 				sql = sql & " where  "
 				' Single quotes are doubled so a name containing an apostrophe stays inside the
 				' SQL literal.
-				sql = sql & " DBname like '" & Replace(newDatabase.Text, "'", "''") & "'"
+				sql = sql & " DBname = '" & Replace(newDatabase.Text, "'", "''") & "'"
 
 				rs.Open(sql, cn_Aziende, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 				' With no match the typed name is kept; with a match, both the company name and
