@@ -360,7 +360,7 @@ L1:
         Stringa = Stringa & "database=cogedatiazienda"
         CNAz.Open(Stringa)
 
-        sql = " select * from link_programma where dbname like '" & Replace(newDatabase.Text, "'", "''") & "'"
+        sql = " select * from link_programma where dbname = '" & Replace(newDatabase.Text, "'", "''") & "'"
 
         rrcd1.Open(sql, CNAz, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
