@@ -582,14 +582,12 @@ L3:
         cn.Execute(sql)
 
 
-        ' SQL Server refuses to drop a column while a default constraint is bound to it. The ADDs
-        ' below create such a constraint, so on later runs these drops fail and the existing
-        ' columns keep their values. When a drop does succeed, the re-added column starts at 0 for
-        ' every row.
-        sql = "ALTER TABLE ClientiCrediti drop column"
+        ' Riba and Presentata, when present, get a default of 0 here and keep their values; when
+        ' missing they are added below.
+        sql = "ALTER TABLE ClientiCrediti ADD DEFAULT 0 FOR"
         sql = sql & "      Riba "
         cn.Execute(sql)
-        sql = "ALTER TABLE ClientiCrediti drop column"
+        sql = "ALTER TABLE ClientiCrediti ADD DEFAULT 0 FOR"
         sql = sql & "      Presentata "
         cn.Execute(sql)
 
@@ -658,7 +656,7 @@ L3:
         ' on the source table during the copy.
         sql = "IF EXISTS(SELECT * FROM ClientiCrediti)"
         sql = sql & "  EXEC('INSERT INTO Tmp_ClientiCrediti (IdDebito, IDFornitore, DataEmissione, ImportoDebito, Descrizione, IdPagamento, IDBanca, idProgettoRendiconto, idTransazione, idsede, DataRegistrazione, numerofattura, riba,Presentata, Bloccata)"
-        sql = sql & "  SELECT IdDebito, IDFornitore, DataEmissione, ImportoDebito, Descrizione, IdPagamento, IDBanca, idProgettoRendiconto, idTransazione, idsede, DataRegistrazione, numerofattura, riba, Presentata,Bloccata FROM ClientiCrediti (HOLDLOCK TABLOCKX)')"
+        sql = sql & "  SELECT IdDebito, IDFornitore, DataEmissione, ImportoDebito, Descrizione, IdPagamento, IDBanca, idProgettoRendiconto, idTransazione, idsede, DataRegistrazione, numerofattura, ISNULL(riba, 0), ISNULL(Presentata, 0), ISNULL(Bloccata, 0) FROM ClientiCrediti (HOLDLOCK TABLOCKX)')"
         cn.Execute(sql)
 
         sql = "SET IDENTITY_INSERT Tmp_ClientiCrediti OFF"
@@ -791,8 +789,8 @@ L3:
         sql = sql & " IdContatto int NULL,"
         sql = sql & " NumeroFattura nvarchar(50) NULL,"
         sql = sql & " DataFattura smalldatetime NULL,"
-        sql = sql & " NRrate smallint NOT NULL default 0,"
-        sql = sql & " RataNr smallint NOT NULL default 0,"
+        sql = sql & " NRrate smallint NOT NULL,"
+        sql = sql & " RataNr smallint NOT NULL,"
         sql = sql & " DataEmissione smalldatetime NULL,"
         sql = sql & " DataPresentazione smalldatetime NULL,"
         sql = sql & " DataScadenza smalldatetime NULL,"
