@@ -375,7 +375,7 @@ L1:
         Dim TT As Integer = 255
         ' The buffer is filled up to a null character, so the text is cut at the first null.
         WNetGetUserA(L_Utente, NomeUtente, TT)
-        NomeUtente = Left(NomeUtente, InStr(NomeUtente, vbNullChar) - 1)
+        If InStr(NomeUtente, vbNullChar) > 0 Then NomeUtente = Left(NomeUtente, InStr(NomeUtente, vbNullChar) - 1)
         ' UserName, when present, takes the place of the network user name.
         If Not IsNt(UserName) Then
             NomeUtente = UserName

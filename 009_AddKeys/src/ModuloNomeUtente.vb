@@ -38,7 +38,7 @@ Module ModuloNomeUtente
         WNetGetUserA("", sBuffer, lBuffLen)
         ' An empty device name asks for the current user; the name ends at the first null
         ' character.
-        NomeUtente = Left(sBuffer, InStr(sBuffer, vbNullChar) - 1)
+        If InStr(sBuffer, vbNullChar) > 0 Then NomeUtente = Left(sBuffer, InStr(sBuffer, vbNullChar) - 1)
 
         Exit Function
 
