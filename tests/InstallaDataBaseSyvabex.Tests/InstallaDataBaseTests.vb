@@ -79,7 +79,7 @@ Public Class InstallaDataBaseTests
             d.Invio("TXTServer")
             d.Scrivi("TXTServerLocale", server)
             d.Invio("TXTServerLocale")
-            Dim odbc = "Driver=SQL Server;Server=" & server & ";UID=;PWD=;Thrusted connection=true;"
+            Dim odbc = "Driver=SQL Server;Server=" & server & ";UID=;PWD=;Trusted_Connection=yes;"
             Assert.Equal({odbc, odbc, server, odbc, server}, files.Select(Function(p) File.ReadAllLines(p)(0)))
             Assert.Empty(d.Messaggi)
         Finally
