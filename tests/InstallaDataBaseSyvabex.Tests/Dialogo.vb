@@ -4,7 +4,8 @@ Imports System.Threading
 ''' <summary>
 ''' One start of program 008 showing its dialog NpwLogon: in an application domain of its own, as
 ''' the program keeps its state in modules. Dispose ends the program (the dialog's OK does it with
-''' End, which would end the tests too: its last message "Done" is left open instead).
+''' End, which would end the tests too: its last message "Done" is left open instead, and the domain
+''' of a program waiting there stays, as unloading it would go on to that End).
 ''' </summary>
 Friend Class Dialogo
     Implements IDisposable
@@ -40,7 +41,7 @@ Friend Class Dialogo
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        AppDomain.Unload(Dominio)
+        If Not Messaggi.Contains("Done") Then AppDomain.Unload(Dominio)
     End Sub
 End Class
 
