@@ -45,8 +45,8 @@ Module ApriDbSede
     Public Function F_Versione() As String
         StringaVersione = My.Application.Info.ProductName
         StringaVersione = StringaVersione & " - Ver.Nr. " & My.Application.Info.Version.Major
-        StringaVersione = StringaVersione & "." & My.Application.Info.Version.Build
         StringaVersione = StringaVersione & "." & My.Application.Info.Version.Minor
+        StringaVersione = StringaVersione & "." & My.Application.Info.Version.Build
         StringaVersione = StringaVersione & "." & My.Application.Info.Version.Revision
         Return StringaVersione
     End Function
@@ -162,6 +162,7 @@ Module ApriDbSede
         cn_temp.Close()
         Exit Function
 L0:
+        If cn_temp.State <> ObjectStateEnum.adStateClosed Then cn_temp.Close()
         MsgBox("Pay attention, please selected DataBase does not match !!!" & vbCrLf _
             & S_C_Temp & vbCrLf & S_C_sql)
         Carica_SCTemp = False
@@ -944,7 +945,7 @@ L0:
 
         sql = Mid(ConnServer, Pos_pwd + (Len(ConnServer) - Pos_pwd), 1)
 
-        If Mid(ConnServer, Pos_pwd + (Len(ConnServer) - Pos_pwd), 1) = ";" Then
+        If IsNt(Pos_pwd) OrElse Mid(ConnServer, InStr(Pos_pwd + 1, ConnServer, "=") + 1, 1) = ";" Then
             Leggi_PWD = ""
         Else
             Pos_key = InStr(Pos_pwd + 1, ConnServer, ";")
