@@ -207,7 +207,7 @@ Partial Module AgenziaDelleEntrateDati
         sql = sql & vbCrLf & " , ('RSLE', 'Recupero spese legali', 'Codice INPS (tipo 3)', 'MMAAAA', 'D')"
         sql = sql & vbCrLf & " , ('SADP', 'Sanzione amministrativa per incremento addizionale passeggeri – omessa comunicazione', 'Matricola INPS (tipo 1)', 'MM/AAAA', 'D')"
         sql = sql & vbCrLf & " , ('SSDP', 'Recupero crediti sanitari', 'Matricola INPS (tipo 1)', 'MM/AAAA', 'D')"
-        sql = sql & vbCrLf & " , ('SSDD ', 'Recupero crediti sanitari', 'Matricola INPS (tipo 1)', 'MM/AAAA', 'D')"
+        sql = sql & vbCrLf & " , ('SSDD', 'Recupero crediti sanitari', 'Matricola INPS (tipo 1)', 'MM/AAAA', 'D')"
         sql = sql & vbCrLf & " , ('TCEB', 'Enti Bilaterali per il Terziario', 'Matricola INPS (tipo 1)', 'MMAAAA', 'D')"
         sql = sql & vbCrLf & " , ('TG15', 'Ente Nazionale Bilaterale per la Formazione E.N.Bi.Form.', 'Matricola INPS (tipo 1)', 'MMAAAA', 'D')"
         sql = sql & vbCrLf & " , ('TUEB', 'Finanziamento Enti Bilaterali Turismo', 'Matricola INPS (tipo 1)', 'MMAAAA', 'D')"
