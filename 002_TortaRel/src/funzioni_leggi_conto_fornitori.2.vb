@@ -120,7 +120,7 @@ Partial Module funzioni_leggi_conto_fornitori
         End With
     End Function
     ''' <summary>
-    ''' The argument is compared to donazioniaperte.idprogetto. The descending order makes the
+    ''' The argument is compared to donazioniaperte.idautonumber. The descending order makes the
     ''' highest idcontroparte the one returned.
     ''' </summary>
     Public Function F_idPartner(ByRef C_Donazione As Object) As Decimal
@@ -132,7 +132,7 @@ Partial Module funzioni_leggi_conto_fornitori
         sSql = sSql & " from "
         sSql = sSql & " donazioniaperte inner join donazionidettagli on "
         sSql = sSql & " donazioniaperte.idautonumber = donazionidettagli.iddonazione"
-        sSql = sSql & " where donazioniaperte.idprogetto = " & ValoreNumerico(C_Donazione) & " order by idcontroparte desc"
+        sSql = sSql & " where donazioniaperte.idautonumber = " & ValoreNumerico(C_Donazione) & " order by idcontroparte desc"
         With rs
             .Open(sSql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If Not .EOF Then

@@ -231,7 +231,7 @@ Partial Module Funzioni_leggi_conto_fornitori
     End Function
 
     ''' <summary>
-    ''' The argument is compared with donazioniaperte.idprogetto, not with a donation id.
+    ''' The argument is compared with donazioniaperte.idautonumber, the donation id.
     ''' </summary>
     Public Function F_idPartner(ByRef C_Donazione As Object) As Decimal
         F_idPartner = 0
@@ -243,9 +243,9 @@ Partial Module Funzioni_leggi_conto_fornitori
             Ssql = Ssql & " from "
             Ssql = Ssql & " donazioniaperte inner join donazionidettagli on "
             Ssql = Ssql & " donazioniaperte.idautonumber = donazionidettagli.iddonazione"
-            ' The descending order puts the largest idcontroparte of the project's detail rows
+            ' The descending order puts the largest idcontroparte of the donation's detail rows
             ' first, and only that row is read.
-            Ssql = Ssql & " where donazioniaperte.idprogetto = ? order by idcontroparte desc"
+            Ssql = Ssql & " where donazioniaperte.idautonumber = ? order by idcontroparte desc"
             Rs.Open(ComandoId(Ssql, C_Donazione), , 1, 2)
             If Rs.EOF = False Then
                 If Not IsNt(Rs.Fields("idcontroparte").Value) Then
