@@ -289,7 +289,8 @@ wexit:
     End Function
     ''' <summary>
     ''' Like F_Invii, but the fully contained periods count donazione plus dono. The pro rata part
-    ''' takes every period that ends before the bound built from IdFine, whatever its start.
+    ''' takes the periods starting before Iddate that end from Iddate up to the bound built from
+    ''' IdFine.
     ''' </summary>
     Function F_InviiTotale(ByRef idRigaDonazione, ByRef Iddate, ByRef IdFine) As Decimal
 
@@ -347,6 +348,12 @@ wexit:
             sqll = sqll + " where "
             sqll = sqll & " idDonazione = ?"
             sqll = sqll & "  and"
+            sqll = sqll & " DataInizio < "
+            sqll = sqll + StringaData(Iddate)
+            sqll = sqll & " and"
+            sqll = sqll & " datafine >= "
+            sqll = sqll + StringaData(Iddate)
+            sqll = sqll & " and"
             sqll = sqll & " datafine < "
             sqll = sqll + MinoreStringaData(IdFine)
             sqll = sqll & " group by DataInizio, datafine "
