@@ -635,7 +635,7 @@ wexit:
             End If
 
             If IsNt(cognome) = False Then
-                Ssql = Ssql & " and   "
+                If IsNt(nome) = False Then Ssql = Ssql & " and   "
                 Ssql = Ssql & " cognome like  '" & Replace(Trim(cognome), "'", "''") & "'"
 
             End If
@@ -646,7 +646,7 @@ wexit:
 
             End If
             If IsNt(nome) = False Then
-                Ssql = Ssql & " and   "
+                If IsNt(cognome) = False Then Ssql = Ssql & " and   "
 
                 Ssql = Ssql & " cognome like  '" & Replace(Trim(nome), "'", "''") & "'"
             End If
