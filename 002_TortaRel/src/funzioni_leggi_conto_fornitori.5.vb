@@ -27,7 +27,7 @@ salta:
                 ' The report date replaces the transaction minimum only when it is earlier. For
                 ' example, a first posting on 10 March and a report date of 1 February give 1
                 ' February.
-                If CDate(Rec.Fields("datareport").Value) < CDate(DataMinimaProgetto) Then
+                If IsNt(DataMinimaProgetto) OrElse CDate(Rec.Fields("datareport").Value) < CDate(DataMinimaProgetto) Then
                     DataMinimaProgetto = Rec.Fields("datareport").Value
                 End If
             End If

@@ -131,7 +131,7 @@ Partial Module Funzioni_leggi_conto_fornitori
         Rs.Open(Sql, ModuliUniversali.cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic, -1)
         If Not Rs.EOF Then
             If Not IsNt(Rs.Fields("DataReport").Value) Then
-                If CDate(Rs.Fields("DataReport").Value) < DataMinimaProgetto Then
+                If IsNt(DataMinimaProgetto) OrElse CDate(Rs.Fields("DataReport").Value) < DataMinimaProgetto Then
                     DataMinimaProgetto = Rs.Fields("DataReport").Value
                 End If
             End If
