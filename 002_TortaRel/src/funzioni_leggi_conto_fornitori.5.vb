@@ -355,7 +355,7 @@ errore:
         Dim Rec_DareAvere As New ADODB.Recordset
         Rec_DareAvere.Open("select * from gruppicoge where idgruppo = " & IdGruppo, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If Not Rec_DareAvere.EOF Then
-            If Not IsNt(Rec_DareAvere.Fields("Idmastro").Value) Then
+            If Not IsNt(Rec_DareAvere.Fields("IdMacro").Value) Then
                 ' This uses the same rule as ContoEconomico but reads the group's IdMacro column:
                 ' 1, 4 or anything above 4.
                 If Rec_DareAvere.Fields("IdMacro").Value = 1 Or Rec_DareAvere.Fields("IdMacro").Value = 4 Or Rec_DareAvere.Fields("IdMacro").Value > 4 Then

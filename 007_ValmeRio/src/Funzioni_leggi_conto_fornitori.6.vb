@@ -180,7 +180,7 @@ Partial Module Funzioni_leggi_conto_fornitori
         rs1.Open("select * from gruppicoge where idgruppo = " & IdGruppo, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If rs1.EOF Then
         Else
-            If IsNt(rs1.Fields("Idmastro").Value) Then
+            If IsNt(rs1.Fields("IdMacro").Value) Then
             Else
                 If rs1.Fields("IdMacro").Value = 1 Or rs1.Fields("IdMacro").Value = 4 Or rs1.Fields("IdMacro").Value > 4 Then
                     w = True
