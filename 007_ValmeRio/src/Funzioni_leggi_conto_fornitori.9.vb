@@ -38,7 +38,7 @@ Partial Module Funzioni_leggi_conto_fornitori
         rs.Open("SELECT  * From TabellaContiUtili where id = 6 ", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If rs.EOF = False Then
             rs.MoveFirst()
-            Id_ContoAperturaMagazzinoIniziale = rs.Fields("idconto").Value
+            If Not IsNt(rs.Fields("idconto").Value) Then Id_ContoAperturaMagazzinoIniziale = rs.Fields("idconto").Value
 
         End If
         rs.Close()
