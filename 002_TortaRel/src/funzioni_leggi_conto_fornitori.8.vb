@@ -97,7 +97,7 @@ Partial Module funzioni_leggi_conto_fornitori
 
 
         rs1.Open(sqll, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-        If Not IsNt(rs1.Fields("idconto").Value) Then
+        If Not rs1.EOF Then
             If Not IsNt(rs1.Fields("idconto").Value) Then Valore = rs1.Fields("idconto").Value
         End If
         rs1.Close()
