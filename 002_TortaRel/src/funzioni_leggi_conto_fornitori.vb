@@ -143,6 +143,7 @@ Partial Module funzioni_leggi_conto_fornitori
         rsConto = New ADODB.Recordset
         '
         rsConto.Open("select max(NrRicevuta) as Numero from donazioniincassi where year(datadonazione) = " & Val(Anno), cn, 3, 3)
+        If Err.Number <> 0 Then Exit Function
         If rsConto.EOF = True Then
             ' An aggregate MAX always returns one row, so a year with no receipts shows up as a
             ' Null Numero. Either way numbering starts at Anno * 1000000 + 1, so 2024 gives

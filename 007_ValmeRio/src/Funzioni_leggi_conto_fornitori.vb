@@ -211,6 +211,7 @@ If IsNt(Anno) = True Then Exit Function
 Dim rRsc As ADODB.Recordset
     rRsc = New ADODB.Recordset
     rRsc.Open("select max(NrRicevuta) as Numero from donazioniincassi where year(datadonazione) = " & NumeroSql(Anno), cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+    If Err.Number <> 0 Then Exit Function
             If rRsc.EOF = True Then
                 F_NumeroRicevuta = (Anno * 1000000) + 1
 
