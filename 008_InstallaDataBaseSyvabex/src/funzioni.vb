@@ -47,6 +47,8 @@ Module funzioni
                     N4 = 5
                 Case Is < 1000000
                     N4 = 6
+                Case Else
+                    N4 = CStr(N2).Length
             End Select
 
             ' When there are more digits than Len, one pad character is still kept.
