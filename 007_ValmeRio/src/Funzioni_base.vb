@@ -283,6 +283,7 @@ ErrGrid:
         Exit Function
 
 ErrGrid:
+        Cn1.Close()
 
     End Function
     Public Function TrovaTabella(ByRef TblOutput As String) As Boolean
@@ -315,6 +316,7 @@ ErrGrid:
         TrovaTabellaEsterna = True
         Exit Function
 ErrGrid:
+        Cn1.Close()
     End Function
     Public Function TrovaTabellaSqlTemp(ByRef TblOutput As String, Optional ByRef NomeFile As String = "") As Boolean
         TrovaTabellaSqlTemp = False
@@ -332,6 +334,7 @@ ErrGrid:
         TrovaTabellaSqlTemp = True
         Exit Function
 ErrGrid:
+        Cn1.Close()
     End Function
     Public Function TrovaTabellaArchivio(ByRef TblOutput As String, Optional ByRef NomeFile As String = "") As Boolean
         TrovaTabellaArchivio = False
@@ -350,6 +353,7 @@ ErrGrid:
         TrovaTabellaArchivio = True
         Exit Function
 ErrGrid:
+        Cn1.Close()
     End Function
 
 End Module
