@@ -66,8 +66,7 @@ errori:
             CD.DefaultExt = "Txt"
         End If
         On Error GoTo errori
-        CD.ShowDialog()
-        ' Filename takes CD.FileName whether or not the user confirmed a file.
+        If CD.ShowDialog() <> DialogResult.OK Then GoTo errori
         Filename = CD.FileName
         LoadTxtControl = True
         Exit Function
