@@ -734,9 +734,10 @@ Partial Friend Class Movimenti_contoExtra
             Else
                 s = DataFine.Text
                 ' Formatta_data rewrites s in place and reports success in ok. The list reloads
-                ' whether or not the date was accepted.
+                ' only when the date was accepted.
                 Formatta_data(s, ok)
                 If ok = False Then
+                    Exit Sub
                 Else
                     DataFine.Text = s
                     s = DateSerial(Year(DataFine.Text), Month(DataFine.Text), Day(DataFine.Text) + 1)
