@@ -33,7 +33,7 @@ Partial Friend Class NpwLogon
 
 		' Like without wildcards matches the whole name, so only the exact name "CogeDati" is
 		' rejected, along with any name containing "archivio".
-		If NomeDataBase Like "CogeDati" Or NomeDataBase Like "*archivio*" Then
+		If newDatabase.Text Like "CogeDati" Or newDatabase.Text Like "*archivio*" Then
 			MsgBox("Wrong database name !!!!!")
 			newDatabase.Text = ""
 			newDatabase.Focus()
@@ -72,8 +72,8 @@ Partial Friend Class NpwLogon
 
 			If Not IsNt(newDatabase.Text) Then
 				newDatabase.Text = Controlla_Likestringa(newDatabase.Text)
-				' Percent signs and spaces are stripped so the LIKE lookup below has no "%"
-				' wildcards and matches the typed name as a whole.
+				' Percent signs and spaces are stripped, and the lookup below matches the typed
+				' name as a whole.
 				newDatabase.Text = Replace(newDatabase.Text, "%", "")
 				newDatabase.Text = Replace(newDatabase.Text, " ", "")
 			End If
@@ -95,7 +95,7 @@ Partial Friend Class NpwLogon
 				sql = sql & " where  "
 				' Single quotes are doubled so a name containing an apostrophe stays inside the
 				' SQL literal.
-				sql = sql & " DBname like '" & Replace(newDatabase.Text, "'", "''") & "'"
+				sql = sql & " DBname = '" & Replace(newDatabase.Text, "'", "''") & "'"
 
 				rs.Open(sql, cn_Aziende, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 				' With no match the typed name is kept; with a match, both the company name and
@@ -282,6 +282,7 @@ Home:
 		End If
 		If Not IsNt(C_server) Then
 			If Not IsNt(ConnServerLocale) Then
+				On Error Resume Next
 				sql = "Select Id, Indirizzo, NomeServer from IndirizziServers " & " where id = " & C_server
 				Apri_SCTemp()
 
@@ -470,7 +471,7 @@ Home:
 		Sconnect = Sconnect & "Server=" & TXTServer.Text & ";"
 		Sconnect = Sconnect & "UID=" & ";"
 		Sconnect = Sconnect & "PWD=" & ";"
-		Dim Trusted_Connection As String = "Thrusted connection=true;"
+		Dim Trusted_Connection As String = "Trusted_Connection=yes;"
 		Sconnect = Sconnect & Trusted_Connection
 
 		On Error GoTo Home
@@ -520,7 +521,7 @@ Home:
 		Sconnect = Sconnect & "Server=" & TXTServerLocale.Text & ";"
 		Sconnect = Sconnect & "UID=" & ";"
 		Sconnect = Sconnect & "PWD=" & ";"
-		Dim Trusted_Connection As String = "Thrusted connection=true;"
+		Dim Trusted_Connection As String = "Trusted_Connection=yes;"
 		Sconnect = Sconnect & Trusted_Connection
 
 		On Error GoTo Home
