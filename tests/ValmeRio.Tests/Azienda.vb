@@ -68,7 +68,10 @@ Public Class Azienda
     End Function
 
     ''' <summary>Runs a job and closes each message box it shows, as a user pressing OK would,
-    ''' returning their texts.</summary>
+    ''' returning their texts. As a user waits for a window to come up, it waits until the window
+    ''' manager has given a shown form the focus and its Activated has run: on a slow machine that
+    ''' comes late, and the next step finds the form unfilled (Avvio_budget fills its list of
+    ''' projects there).</summary>
     Public Shared Function ModaliChiuse(lavoro As Action) As List(Of String)
         Dim testi As New List(Of String)
         Dim t As New Timer With {.Interval = 200}
@@ -84,6 +87,13 @@ Public Class Azienda
         t.Start()
         Try
             lavoro()
+            Application.DoEvents()
+            Dim fine = Date.Now.AddSeconds(10)
+            While (Form.ActiveForm Is Nothing OrElse Not Form.ActiveForm.Visible) AndAlso Application.OpenForms.Cast(Of Form).Any(Function(f) f.Visible) AndAlso Date.Now < fine
+                Application.DoEvents()
+                Threading.Thread.Sleep(10)
+            End While
+            ' The focus is there; the Activated that it raises is still in the queue.
             Application.DoEvents()
         Finally
             t.Stop()
