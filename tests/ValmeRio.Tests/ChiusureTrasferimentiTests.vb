@@ -44,6 +44,11 @@ Public MustInherit Class Contabilita
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Azienda.ChiudiForm()
+        ' The tests run the program's jobs one after another in one process, as no user does: the
+        ' connections that its jobs leave open go back to the pool only once they are collected,
+        ' and without a collection a long run waits on a full pool.
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
     End Sub
 
     ''' <summary>The company open for this computer, as Apri_Sede opens it, and the user's rights and
