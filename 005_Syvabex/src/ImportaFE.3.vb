@@ -257,9 +257,9 @@ FineMenu:
             Exit Sub
         End If
         With rrcd1
-            ' Any row with a nonzero taxable amount whose idConto is zero or negative blocks
+            ' Any row with a nonzero taxable amount whose idConto is NULL, zero or negative blocks
             ' posting, so nothing is written until every amount line has an account.
-            sql = "SELECT * FROM FE_Temp" & NomePc & " where Not idConto > 0 And (ImponibileImporto <>0 ) And Not ImponibileImporto Is NULL"
+            sql = "SELECT * FROM FE_Temp" & NomePc & " where (idConto Is NULL Or Not idConto > 0) And (ImponibileImporto <>0 ) And Not ImponibileImporto Is NULL"
             .Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
             If Not .EOF Then
                 .Close()
