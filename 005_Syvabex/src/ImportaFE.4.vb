@@ -151,10 +151,8 @@ L0:
 
         End While
 
-        objStreamReader.Close()
-
-
 L0:
+        If objStreamReader IsNot Nothing Then objStreamReader.Close()
 
         Close_rrcd()
 
@@ -331,22 +329,22 @@ L1:
             Testo = Replace(Testo, vbTab, "")
             ' The row Id is passed to SotituisciDes through C_Riga and reset afterwards.
             C_Riga = rrcd0("ID").Value
-            If (Testo Like "DatiRitenuta" & "*") Then FE_RitFisc = True
+            If (Testo Like "<DatiRitenuta" & "*") Then FE_RitFisc = True
             If (Testo Like "*" & "/DatiRitenuta" & "*") Then FE_RitFisc = False
 
-            If (Testo Like "DatiCassaPrevidenziale" & "*") Then FE_Cassa = True
+            If (Testo Like "<DatiCassaPrevidenziale" & "*") Then FE_Cassa = True
             If (Testo Like "*" & "/DatiCassaPrevidenziale" & "*") Then FE_Cassa = False
 
             ' Closing tests run before opening tests, so a row matching both leaves the section
             ' open.
-            If (Testo Like "*" & "<\FatturaElettronicaHeader" & ">" & "*") Then FE_header = False
-            If (Testo Like "*" & "<\IdTrasmittente" & ">" & "*") Then FE_IdInvia = False
-            If (Testo Like "*" & "<\CedentePrestatore" & ">" & "*") Then FE_For1 = False
-            If (Testo Like "*" & "<\CessionarioCommittente" & ">" & "*") Then FE_Cliente = False
-            If (Testo Like "*" & "<\DatiGenerali" & ">" & "*") Then FE_DatiGen = False
+            If (Testo Like "*" & "</FatturaElettronicaHeader" & ">" & "*") Then FE_header = False
+            If (Testo Like "*" & "</IdTrasmittente" & ">" & "*") Then FE_IdInvia = False
+            If (Testo Like "*" & "</CedentePrestatore" & ">" & "*") Then FE_For1 = False
+            If (Testo Like "*" & "</CessionarioCommittente" & ">" & "*") Then FE_Cliente = False
+            If (Testo Like "*" & "</DatiGenerali" & ">" & "*") Then FE_DatiGen = False
 
-            If (Testo Like "*" & "<\DettaglioLinee" & ">" & "*") Then FE_Corpo = False
-            If (Testo Like "*" & "<\DatiRiepilogo" & ">" & "*") Then FE_Piede = False
+            If (Testo Like "*" & "</DettaglioLinee" & ">" & "*") Then FE_Corpo = False
+            If (Testo Like "*" & "</DatiRiepilogo" & ">" & "*") Then FE_Piede = False
 
             If (Testo Like "*" & "<FatturaElettronicaHeader" & ">" & "*") Then FE_header = True
             If (Testo Like "*" & "<IdTrasmittente" & ">" & "*") Then FE_IdInvia = True
