@@ -74,10 +74,10 @@ Partial Public Class ImportaFE
                 ' current culture whose decimal separator is a comma.
                 C_RitFisc = Replace(SotituisciDes, ".", ",")
             End If
-            If Valore Like "*<AliquotaRitenuta>20.00</AliquotaRitenuta>*" Then
+            If Valore Like "*<AliquotaRitenuta>*</AliquotaRitenuta>*" Then
                 C_AliqRF = Replace(SotituisciDes, ".", ",")
             End If
-            If Valore Like "*<AliquotaRitenuta>20.00</AliquotaRitenuta>*" Then
+            If Valore Like "*<CausalePagamento>*</CausalePagamento>*" Then
                 C_CausRF = SotituisciDes
             End If
         End If
