@@ -398,10 +398,16 @@ Errore__:
             ' Opens only the row with this id from the current workstation's import table, using a
             ' keyset cursor with a pessimistic lock. The new text is written through the
             ' recordset's first field, which is the Causale column.
-            rr.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
-            rr.Fields(0).Value = DataGrid4.Rows(PosDgv1).Cells(CampoLetto).Value
-            rr.Update()
-            rr.Close()
+            Try
+                rr.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+                rr.Fields(0).Value = DataGrid4.Rows(PosDgv1).Cells(CampoLetto).Value
+                rr.Update()
+            Finally
+                If (rr.State And ObjectStateEnum.adStateOpen) <> 0 Then
+                    If rr.EditMode <> EditModeEnum.adEditNone Then rr.CancelUpdate()
+                    rr.Close()
+                End If
+            End Try
             rr = Nothing
         End If
 
