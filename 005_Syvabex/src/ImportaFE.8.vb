@@ -20,8 +20,7 @@ Partial Public Class ImportaFE
 
         DataGrid1.Columns.Clear()
 
-        ' From here ERR1 resumes silently, so a failed query leaves the grid empty with no
-        ' message.
+        ' From here ERR1 shows the error and resumes, so a failed query leaves the grid empty.
         On Error GoTo ERR1
 
         sql = " SELECT"
@@ -108,10 +107,12 @@ Partial Public Class ImportaFE
         DataGrid1.Columns(11).Width = 90
         DataGrid1.Columns(12).Width = 150
         DataGrid1.Columns(13).Width = 250
-        ' These lines run after FormattaDettaglio, so columns 12 and 13 are shown whatever
-        ' IsNt(C_ProgettoR) returned there.
-        DataGrid1.Columns(12).Visible = True
-        DataGrid1.Columns(13).Visible = True
+        ' These lines run after FormattaDettaglio, so columns 12 and 13 are shown only when
+        ' IsNt(C_ProgettoR) is false, as there.
+        If Not IsNt(C_ProgettoR) Then
+            DataGrid1.Columns(12).Visible = True
+            DataGrid1.Columns(13).Visible = True
+        End If
         DataGrid1.Columns(12).HeaderText = "Progetto"
         ' Column 13 is Check1, the account text built above.
         DataGrid1.Columns(13).HeaderText = "Budget Line"
@@ -152,6 +153,7 @@ Partial Public Class ImportaFE
 
         Exit Sub
 ERR1:
+        MsgBox(Err.Description)
         Resume Next
     End Sub
     ''' <summary>
