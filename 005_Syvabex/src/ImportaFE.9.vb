@@ -196,9 +196,9 @@ Partial Public Class ImportaFE
 
             SqlStringC = "SELECT "
             SqlStringC += vbCrLf + " IDContatto"
-            ' In SQL Server, with the default null handling, a null NomeSocietà or Badge makes the
-            ' whole text null, so that contact shows an empty entry.
-            SqlStringC += vbCrLf + "  , NomeSocietà + ' ' + Badge "
+            ' A null NomeSocietà or Badge is read as empty text, so that contact still shows the
+            ' other part.
+            SqlStringC += vbCrLf + "  , ISNULL(NomeSocietà, '') + ' ' + ISNULL(Badge, '') "
             SqlStringC += vbCrLf + " as CBadge "
             ' There is no filter, so every contact is offered for every line.
             SqlStringC += vbCrLf + " FROM  Contatti  "
