@@ -46,14 +46,18 @@ Partial Public Class ImportaFEIVA_ACQ
         Loop While IsNt(LaRigaDocumento)
 
         ' From here until the handler is restored, a failing statement is skipped silently and the
-        ' next one runs.
+        ' next one runs, except that a failure setting the VAT number ends the posting.
         On Error Resume Next
         ' Must run before the temp rows are read, because every posted row takes NumeroFattura
         ' from the NumeroFatturaIVA column set here.
-        Call EseguiSqlComm("Update  FE_Temp" & NomePc & "  set numerofatturaIVA = " & LaRigaDocumento)
+        cn.Execute("Update  FE_Temp" & NomePc & "  set numerofatturaIVA = " & LaRigaDocumento)
+        If Err.Number <> 0 Then
+            Call MsgBox(Err.Description)
+            Exit Sub
+        End If
 
         ' The journal number is taken and shown after the VAT number. Every row written later
-        ' carries it in numerotransazione.
+        ' carries it in numerotransazione; AggiornaProgressivoPrimaNota retries until it has one.
         Call AggiornaProgressivoPrimaNota(NumeroRegistrazione)
         Call MsgBox("Num. Reg. " & NumeroRegistrazione)
 
