@@ -266,8 +266,8 @@ L0:
             CommonDialog1Open.ShowDialog()
 
             If Not IsNt(CommonDialog1Open.FileName) Then
-                ' From here on, any error jumps to L0, which resumes at the next statement. A
-                ' failing step is skipped and the remaining steps still run.
+                ' From here on, any error jumps to L0, which shows the message and ends the
+                ' procedure.
                 On Error GoTo L0
                 NomeFileImp.Text = CommonDialog1Open.FileName
 
@@ -285,7 +285,10 @@ L0:
                     rrcd0.Close()
                 End If
             Else
+                Exit Sub
             End If
+        Else
+            Exit Sub
         End If
 
         ' The text is cleaned first, so the empty-row deletes below also remove rows that cleaning
@@ -313,8 +316,9 @@ L0:
         DCProgetti.Focus()
         FineImport()
         Exit Sub
-' Every error after 274 lands here and is skipped without a message.
+' Every error after 274 lands here; it is shown and the procedure ends.
 L0:
-        Resume Next
+        MsgBox(Err.Description)
+        Exit Sub
     End Sub
 End Class
