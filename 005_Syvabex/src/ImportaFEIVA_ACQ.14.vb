@@ -201,6 +201,7 @@ Partial Public Class ImportaFEIVA_ACQ
 						LggRegistraPag()
 					End If
 				End If
+				If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical) : Err.Clear()
 				
 				'FINE PAGAMENTO 
 				
@@ -242,6 +243,7 @@ Partial Public Class ImportaFEIVA_ACQ
 				RidimensionaPiede()
 				RidimensionaXML()
 				AzzeraAnagrafica()
+				If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical) : Err.Clear()
 			End If
 		End If
 		
@@ -438,7 +440,7 @@ Partial Public Class ImportaFEIVA_ACQ
 				End If
 				If Not DataGrid3.Columns("CBadge") Is Nothing Then
 					
-					If Not IsDBNull(i) Then
+					If Not IsDBNull(DataGrid3.Rows(i).Cells("IdConto").Value) Then
 						Dim ck As Double : ck = DataGrid3.Rows(i).Cells("IdConto").Value
 						' Accounts that do not use badges get a yellow badge cell, and their
 						' work-table badge is cleared.
@@ -491,7 +493,7 @@ Partial Public Class ImportaFEIVA_ACQ
 				DataGrid1.Rows(i).Selected = True
 				If Not IsNothing.IsNt(DataGrid1.Rows(i).Cells("Check1").Value) Then
 					Stringa = DataGrid1.Rows(i).Cells("Check1").Value
-					Dim bl As DataGridViewComboBoxCell : bl = w.Cells("Blined")
+					Dim bl As DataGridViewComboBoxCell : bl = DataGrid1.Rows(i).Cells("Blined")
 					bl.Value = Stringa
 					
 				End If
