@@ -247,6 +247,8 @@ Partial Public Class ImportaFEIVA_ACQ
                     DCBItem.Text = CaricaValoriControlli.CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_contoPag)
                 End If
                 DcConto.Text = CaricaValoriControlli.CaricaValore("contatti", "NomeSocietà + ' ' + Badge", "idcontatto", C_ContattoPag)
+            Else
+                rrcd21.Close()
             End If
         Else
             DCBItem.Text = CaricaValoriControlli.CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_contoPag)
