@@ -13,8 +13,8 @@ Partial Public Class ImportaFEIVA_ACQ
     Private Sub LggRegistraPag()
         Dim Reg As Long
         ' Any failing statement jumps to L0, which shows the error, saves the last SQL text and
-        ' resumes at the next statement, so the remaining rows are still written after a failed
-        ' field or query.
+        ' resumes at the next statement. While the ledger rows are built, L1 is used instead: it
+        ' shows the error, undoes the rows of Reg and leaves the routine.
         On Error GoTo L0
         ' The global sede id is loaded when missing, since every row stores it in idsede and the
         ' routines after the inserts receive it.
@@ -27,13 +27,14 @@ Partial Public Class ImportaFEIVA_ACQ
         MsgBox("Num. Reg. " & Reg)
         Close_rrcd()
         ' rrcd4
-        On Error GoTo L0
+        On Error GoTo L1
+        cn.BeginTrans()
         sql = " Select "
         sql = sql & vbCrLf & " *"
         sql = sql & vbCrLf & " FROM FE_Temp" & NomePc & " As F"
         sql = sql & vbCrLf & " WHERE Not F.NomeSocietà Is NULL"
         ' Only the record at the current position, the first by ID, is read. With no matching row,
-        ' reading Fields raises an error that L0 reports before carrying on.
+        ' reading Fields raises an error that L1 reports before stopping.
         sql = sql & vbCrLf & " ORDER BY ID"
         rrcd0.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         ' Left caps the description at 60 characters.
@@ -153,7 +154,7 @@ Partial Public Class ImportaFEIVA_ACQ
         rrcd4.Fields("AvereRendiconto").Value = rrcd4.Fields("importoprelievi").Value * Tasso
         rrcd4.Fields("IsoValuta").Value = Iso
         ' The stored rate is the inverse of Tasso. Example: Tasso 0.9 turns 100 into 90 and stores
-        ' about 1.111. A Tasso of 0 gives an infinite Double here, and the failure goes to L0.
+        ' about 1.111. A Tasso of 0 gives an infinite Double here, and the failure goes to L1.
         rrcd4.Fields("TassoCambio").Value = 1 / Tasso
         rrcd4.Update()
         ' The counter-entry repeats the first row but puts the same amount on the withdrawal side,
@@ -381,6 +382,8 @@ Partial Public Class ImportaFEIVA_ACQ
         ' and the sede id.
         rrcd4.Close()
         rrcd0.Close()
+        cn.CommitTrans()
+        On Error GoTo L0
 
         P_AggiornaLoco(Reg, Identificasede.Id_SedeGlobale)
         AggiornaScadenziari(Reg, Identificasede.Id_SedeGlobale, False)
@@ -399,5 +402,16 @@ L0:
         MsgBox(Err.Description)
         SalvaInTxtComando(sql)
         Resume Next
+L1:
+        MsgBox(Err.Description)
+        SalvaInTxtComando(sql)
+        Resume L2
+L2:
+        On Error Resume Next
+        rrcd4.CancelUpdate()
+        cn.RollbackTrans()
+        rrcd4.Close()
+        rrcd0.Close()
+        Me.Cursor = Cursors.Default
     End Sub
 End Class
