@@ -38,9 +38,9 @@ Partial Class ImportaFEIVA_ACQ
         CaricaValoriControlli.CaricaCB(ComboSedeAmm, "Select * FROM elencosedi order by città", "Città", "idsede")
         VariabiliComuni.sql = "Select  "
         VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & " IdContatto, "
-        ' In SQL Server, + with a NULL operand normally gives NULL, so a NULL Badge can make
-        ' the display text NULL.
-        VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & " NomeSocietà + ' ' + Badge as nomesocietà "
+        ' In SQL Server, + with a NULL operand normally gives NULL, so a NULL Badge is read
+        ' as an empty string here.
+        VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & " NomeSocietà + ' ' + ISNULL(Badge, '') as nomesocietà "
         VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & " FROM contatti "
         VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & " Where "
         ' Keeps only contacts whose anagraphic type points to an account with IdMastro 2.
