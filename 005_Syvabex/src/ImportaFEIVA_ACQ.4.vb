@@ -10,13 +10,13 @@ Partial Public Class ImportaFEIVA_ACQ
         Dim Rst As Recordset
         Rst = rrcd1
         Rst.Open(NomeTabella, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
-        ' Only the file open and the first read use errori1. It shows the message and carries on
-        ' with the next statement.
+        ' Only the file open and the first read use errori1. It shows the message, releases the
+        ' file and the table, and leaves.
         On Error GoTo errori1
         objStreamReader = New StreamReader(Nometxt)
         linea = objStreamReader.ReadLine()
-        ' From here any error jumps to errori. The lines not yet read are skipped, but the stored
-        ' rows are still parsed.
+        ' From here any error jumps to errori. The lines not yet read are skipped, and the error
+        ' goes on to the caller, which shows it and does not parse the stored rows.
         On Error GoTo errori
         Stringa = linea 'Sostituisce caratteri strani
         Stringa = Replace(Stringa, vbTab, "")
@@ -37,15 +37,20 @@ Partial Public Class ImportaFEIVA_ACQ
                 Rst.Update()
             End If
         Loop
-        objStreamReader.Close()
-' The normal path also falls through here, so the cleanup and LeggiFE always run.
+' The normal path also falls through here, so the cleanup always runs and LeggiFE runs when no
+' error occurred.
 errori:
+        objStreamReader.Close()
         Rst = Nothing
         rrcd1.Close()
+        If Err.Number <> 0 Then Err.Raise(Err.Number, , Err.Description)
         LeggiFE()
         Exit Sub
 errori1:    MsgBox(Err.Description)
-        Resume Next
+        If objStreamReader IsNot Nothing Then objStreamReader.Close()
+        Rst = Nothing
+        rrcd1.Close()
+        Exit Sub
     End Sub
 
     Public Sub RiletturaXML()
@@ -74,8 +79,8 @@ L7:         Stringa = Rst1.Fields("Testo").Value
             lenStr = Len(Stringa)
             str_Len = InStr(1, Stringa, "<FatturaElettronicaHeader>")
             If str_Len = 0 Then
-                If Rst1.EOF Then GoTo L1006
                 Rst1.MoveNext()
+                If Rst1.EOF Then GoTo L1006
                 GoTo L7
             End If
             ' Keeps the text from the header tag onward. With the tag at position 40 of 100
@@ -103,6 +108,14 @@ L7:         Stringa = Rst1.Fields("Testo").Value
             Loop
             If Rst1.EOF Then GoTo L1006
             Rst1.MoveNext()
+            Do While Rst1.EOF = False
+                Stringa = Trim(Rst1.Fields("Testo").Value)
+                rrcd1.AddNew()
+                rrcd1.Fields("Testo").Value = Stringa
+                rrcd1.Update()
+                If Stringa Like "*</FatturaElettronicaBody>*" Then GoTo L1006
+                Rst1.MoveNext()
+            Loop
         Loop
         Rst1.Close()
         rrcd1.Close()
@@ -194,13 +207,13 @@ errori1:    MsgBox(Err.Description)
             If Stringa1 Like "*</DatiRitenuta>*" Then FE_RitFisc = False
             If Stringa1 Like "*<DatiCassaPrevidenziale>*" Then FE_Cassa = True
             If Stringa1 Like "*</DatiCassaPrevidenziale>*" Then FE_Cassa = False
-            If Stringa1 Like "*<\FatturaElettronicaHeader>*" Then FE_Header = False
-            If Stringa1 Like "*<\IdTrasmittente>*" Then FE_IdInvia = False
-            If Stringa1 Like "*<\CedentePrestatore>*" Then FE_For1 = False
-            If Stringa1 Like "*<\CessionarioCommittente>*" Then FE_Cliente = False
-            If Stringa1 Like "*<\DatiGenerali>*" Then FE_DatiGen = False
-            If Stringa1 Like "*<\DettaglioLinee>*" Then FE_Corpo = False
-            If Stringa1 Like "*<\DatiRiepilogo>*" Then FE_Piede = False
+            If Stringa1 Like "*</FatturaElettronicaHeader>*" Then FE_Header = False
+            If Stringa1 Like "*</IdTrasmittente>*" Then FE_IdInvia = False
+            If Stringa1 Like "*</CedentePrestatore>*" Then FE_For1 = False
+            If Stringa1 Like "*</CessionarioCommittente>*" Then FE_Cliente = False
+            If Stringa1 Like "*</DatiGenerali>*" Then FE_DatiGen = False
+            If Stringa1 Like "*</DettaglioLinee>*" Then FE_Corpo = False
+            If Stringa1 Like "*</DatiRiepilogo>*" Then FE_Piede = False
             If Stringa1 Like "*<FatturaElettronicaHeader>*" Then FE_Header = True
             If Stringa1 Like "*<IdTrasmittente>*" Then FE_IdInvia = True
             If Stringa1 Like "*<CedentePrestatore>*" Then FE_For1 = True
