@@ -49,8 +49,8 @@ Partial Public Class ImportaFEIVA_ACQ
             ' Decimal points become commas before the implicit conversion, so "20.00" reads as 20
             ' only under a culture whose decimal separator is a comma.
             If Valore Like "*ImportoRitenuta>*</ImportoRitenuta>*" Then C_RitFisc = Replace(Campo, ".", ",")
-            If Valore Like "*<AliquotaRitenuta>20.00</AliquotaRitenuta>*" Then C_AliqRF = Replace(Campo, ".", ",")
-            If Valore Like "*<AliquotaRitenuta>20.00</AliquotaRitenuta>*" Then C_CausRF = Campo
+            If Valore Like "*<AliquotaRitenuta>*</AliquotaRitenuta>*" Then C_AliqRF = Replace(Campo, ".", ",")
+            If Valore Like "*<CausalePagamento>*</CausalePagamento>*" Then C_CausRF = Campo
         End If
 
         If FE_Cassa = True Then
@@ -102,7 +102,7 @@ Partial Public Class ImportaFEIVA_ACQ
         If Valore Like "*<TipoDocumento>*</TipoDocumento>*" Then C_TipoDocumento = Campo
         If Valore Like "*<Divisa>*</Divisa>*" Then C_ISOVal = Campo
         If Valore Like "*<Data>*</Data>*" Then C_Data = Campo
-        If Valore Like "*<Numero>*</Numero>*" Then C_Numero = Replace(Campo, ".", ",")
+        If Valore Like "*<Numero>*</Numero>*" Then C_Numero = Campo
         If Valore Like "*<ImportoTotaleDocumento>*</ImportoTotaleDocumento>*" Then C_ImportoTotaleDocumento = Replace(Campo, ".", ",")
         If Valore Like "*<Causale>*</Causale>*" Then C_Causale = Campo
         ' When IsNothing.IsNt holds for C_Causale, the first Descrizione seen fills it, including
