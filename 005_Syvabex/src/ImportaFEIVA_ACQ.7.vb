@@ -94,11 +94,11 @@ Partial Public Class ImportaFEIVA_ACQ
             Data.Text = DataDoc.Text
         End If
         ' The registration date is never left earlier than the document date.
-        If CDate(Data.Text) < CDate(DataDoc.Text) Then
+        If IsDate(Data.Text) AndAlso IsDate(DataDoc.Text) AndAlso CDate(Data.Text) < CDate(DataDoc.Text) Then
             Data.Text = DataDoc.Text
         End If
         ' Nor earlier than the fiscal year start date Id_DataEsercizio.
-        If CDate(Data.Text) < Id_DataEsercizio Then Data.Text = Id_DataEsercizio
+        If IsDate(Data.Text) AndAlso CDate(Data.Text) < Id_DataEsercizio Then Data.Text = Id_DataEsercizio
         ' Without a separate administrative seat, the competence seat is used for both.
         If Not UsaSedeAmm() And Not IsNt(C_SedeComp) Then C_SedeAmm = C_SedeComp
         With Data
@@ -177,7 +177,7 @@ Partial Public Class ImportaFEIVA_ACQ
         If Not IsDate(Data_report.Text) Or CDate(Data_report.Text) = CDate(CStr(Today)) Then
             Data_report.Text = Data.Text
         End If
-        Data_report.Text = C_Data
+        If Not IsDate(Data_report.Text) Then Data_report.Text = C_Data
         With Data_report
             .Select(0, Len(.Text))
         End With
