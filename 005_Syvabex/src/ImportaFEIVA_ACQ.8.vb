@@ -35,9 +35,13 @@ Partial Public Class ImportaFEIVA_ACQ
                 sql = "Select  " & Cname & " FROM FE_Temp" & NomePc
                 sql = sql & vbCrLf & " where  id=" & DataGrid4.Rows(PosDgv1).Cells("id").Value
                 .Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
-                .Fields(0).Value = DataGrid4.Rows(PosDgv1).Cells(Cname).Value
-                .Update()
-                .Close()
+                Try
+                    .Fields(0).Value = DataGrid4.Rows(PosDgv1).Cells(Cname).Value
+                    .Update()
+                Finally
+                    If Not .EOF AndAlso Not .BOF AndAlso .EditMode <> EditModeEnum.adEditNone Then .CancelUpdate()
+                    .Close()
+                End Try
             End With
         End If
         SalvaValore = ""
@@ -285,7 +289,7 @@ Errore_:        MsgBox(Err.Description)
         ' pick the right combo branch.
         NomeCella = DataGrid3.Columns(e.ColumnIndex).Name
         SalvaValore = ""
-        SalvaValore = DataGrid3.Rows(PosDgv1).Cells(NomeCella).Value
+        SalvaValore = DataGrid3.Rows(PosDgv3).Cells(NomeCella).Value
 
     End Sub
     Private Sub DataGrid3_CellEnter(sender As Object, e As DataGridViewCellEventArgs) Handles DataGrid3.CellEnter
@@ -297,7 +301,7 @@ Errore_:        MsgBox(Err.Description)
         N_riga = DataGrid3.Rows(DataGrid3.CurrentRow.Index).Cells("ID").Value
         NomeCella = DataGrid3.Columns(e.ColumnIndex).Name
         SalvaValore = ""
-        SalvaValore = DataGrid3.Rows(PosDgv1).Cells(NomeCella).Value
+        SalvaValore = DataGrid3.Rows(PosDgv3).Cells(NomeCella).Value
     End Sub
 
     Private Sub DataGrid3_DataError(ByVal sender As Object, ByVal e As DataGridViewDataErrorEventArgs) Handles DataGrid3.DataError
