@@ -410,6 +410,7 @@ errori:
         TblInput = " select UltimaDataAcquisti,UltimaDataAcquistir, UltimaDatavendite, UltimaDatavenditer from ivasezionale where id = " & Sezionale_Iva
 
         rrcd0.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+        Try
         If Not rrcd0.EOF Then
             If Tipoiva = "A" Or Tipoiva = "AR" Then
                 ' If the last purchase date is strictly later, it is kept as it is. On a tie or an
@@ -433,7 +434,9 @@ errori:
                 End If
             End If
         End If
-        rrcd0.Close()
+        Finally
+            rrcd0.Close()
+        End Try
     End Sub
 
     Private Function IdContoiva() As Double
@@ -504,7 +507,7 @@ errori:
             sql = sql & vbCrLf & "       Exists ( SELECT IdTipoAnagrafica   "
             sql = sql & vbCrLf & "                      FROM tipoanagrafica T  "
             sql = sql & vbCrLf & "                      INNER JOIN conti CO ON T.IDConto = CO.IdConto"
-            sql = sql & vbCrLf & "                      WHERE (CO.IdMastro = 3)"
+            sql = sql & vbCrLf & "                      WHERE (CO.IdMastro = 3) AND T.IdTipoAnagrafica = tipoanagrafica.IdTipoAnagrafica"
             sql = sql & vbCrLf & "               )"
             sql = sql & vbCrLf & " order by tipoanagrafe"
 
@@ -515,7 +518,7 @@ errori:
             sql = sql & vbCrLf & "       Exists ( SELECT IdTipoAnagrafica   "
             sql = sql & vbCrLf & "                      FROM tipoanagrafica T  "
             sql = sql & vbCrLf & "                      INNER JOIN conti CO ON T.IDConto = CO.IdConto"
-            sql = sql & vbCrLf & "                      WHERE (CO.IdMastro = 2)"
+            sql = sql & vbCrLf & "                      WHERE (CO.IdMastro = 2) AND T.IdTipoAnagrafica = tipoanagrafica.IdTipoAnagrafica"
             sql = sql & vbCrLf & "               )"
             sql = sql & vbCrLf & " order by tipoanagrafe"
 
