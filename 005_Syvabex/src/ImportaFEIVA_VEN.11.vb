@@ -24,9 +24,8 @@ Partial Public Class ImportaFEIVA_VEN
 TryAgainiVA:
         Call AggiornaProgressivoIva(Sezionale_Iva, Tipoiva, TransSum)
         If IsNt(TransSum) = True Then GoTo TryAgainiVA
-        ' From here to the next On Error GoTo, failures in the numbering and the temp-table
-        ' updates are skipped silently.
-        On Error Resume Next
+        ' Failures in the numbering and the temp-table updates go to the error handler.
+        On Error GoTo errorHandler
         'UPDATE DEL NUMERO PROGRESSIVO DI REGISTRAZIONE
         Call EseguiSqlComm("Update  FE_Temp" & NomePc & "  set numerofatturaIVA = " & TransSum)
 
@@ -162,6 +161,7 @@ TTRRIva:
         ' The counterparty line carries the whole document total in the prelievi column. The
         ' per-rate lines carry their amounts in depositi.
         rrcd4.Fields("europrelievi").Value = rrcd0.Fields("ImportoTotaleDocumento").Value
+        rrcd4.Fields("importoprelievi").Value = rrcd0.Fields("ImportoTotaleDocumento").Value
         If rrcd4.Fields("IdValuta").Value = 1001 Then
             rrcd4.Fields("importodepositi").Value = 0
             rrcd4.Fields("importoprelievi").Value = rrcd0.Fields("ImportoTotaleDocumento").Value
@@ -853,9 +853,13 @@ errorHandler:
         MsgBox(Err.Description)
         Call SalvaInTxtComando(sql)
 
-        ' Execution continues after the failing statement, so one failed step does not stop the
-        ' remaining lines or updates.
-        Resume Next
+        ' The procedure stops at the first failed step, so no further lines or updates are
+        ' written. A line still being added is dropped and the recordsets are closed.
+        Resume Chiudi
+Chiudi:
+        On Error Resume Next
+        rrcd4.CancelUpdate()
+        Call Close_rrcd()
 
 
     End Sub
