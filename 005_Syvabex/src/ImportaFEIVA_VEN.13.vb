@@ -244,10 +244,10 @@ errori:
         ' Amounts kept between steps are cleared for the new file.
         C_ImportoTotaleDocumento = 0
         C_ImportoPagamento = 0
-        C_Data = CDate("")
-        DataDoc.Text = CStr(C_Data)
-        Data.Text = CStr(C_Data)
-        Data_report.Text = CStr(C_Data)
+        C_Data = Nothing
+        DataDoc.Text = ""
+        Data.Text = ""
+        Data_report.Text = ""
         NomeFileImp.Text = ""
         ' Both branches, and a dialog closed without a file, continue to the cleaning and reading
         ' steps below.
