@@ -288,8 +288,10 @@ Partial Public Class ImportaFEIVA_VEN
             sql += vbCrLf + "      And NumeroFatturaAcquisto = F.Numero)"
 
 
+            Dim Registrata As Boolean = False
             .Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
-            If Not .EOF Then
+            Registrata = Not .EOF
+            If Registrata Then
                 .Close()
                 MsgBox("Fattura già registrata!!!!")
                 Exit Sub
@@ -371,6 +373,7 @@ Partial Public Class ImportaFEIVA_VEN
             ' Registry type always comes from the contact; payment is taken from it only when not
             ' already set.
             C_Tipo_Contatto = CaricaValore("Contatti", "IdTipoAnagrafica", "IdContatto", C_Contatto)
+            DataTipoAnagr.Text = CaricaValore("tipoanagrafica", "TipoAnagrafe", "IdTipoAnagrafica", C_Tipo_Contatto)
             If IsNt(C_Pagamento) Then C_Pagamento = CaricaValore("Contatti", "IdPagamento", "IdContatto", C_Contatto)
 
             TblInput = "select * from partitadoppia where idcontatto = " & C_Contatto
