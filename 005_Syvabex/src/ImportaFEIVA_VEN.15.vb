@@ -292,6 +292,8 @@ Partial Public Class ImportaFEIVA_VEN
 					DCBItem.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_contoPag)
 				End If
 				DcConto.Text = CaricaValore("contatti", "NomeSocietà + ' ' + Badge", "idcontatto", C_ContattoPag)
+			Else
+				rrcd21.Close()
 			End If
 		Else
 			DCBItem.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_contoPag)
