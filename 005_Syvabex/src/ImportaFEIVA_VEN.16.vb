@@ -18,7 +18,7 @@ Partial Public Class ImportaFEIVA_VEN
 		Dim DProgressivo As Long
 
         ' With Resume Next in the handler, a failing statement shows its message, logs sql and
-        ' execution continues, so later rows and updates still run.
+        ' execution continues. A failure while the two rows are written undoes both rows instead.
         On Error GoTo ERR
 
         If IsNt(Id_SedeGlobale) Then Call IdSedeGlobal()
@@ -42,6 +42,9 @@ Partial Public Class ImportaFEIVA_VEN
 		C_Description = Strings.Left(C_NomeSocietà + " Fatt." & rrcd0!Numero & " " & DataDoc.Text, 60)
         ' Opened only so AddNew can append rows. The rows it returns are not read.
         rrcd4.Open("select * from partitadoppia where idtransazione =0", cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+        Dim InTrans As Boolean
+        cn.BeginTrans()
+        InTrans = True
 
         rrcd4.AddNew()
         rrcd4!dataTransazione = DataPag.Text
@@ -216,6 +219,8 @@ Partial Public Class ImportaFEIVA_VEN
         rrcd4!IsoValuta = Isovaluta
         rrcd4!TassoCambio = 1 / Tcambio
         rrcd4.Update()
+        cn.CommitTrans()
+        InTrans = False
 
 		rrcd4.Close()
 
@@ -243,7 +248,14 @@ Partial Public Class ImportaFEIVA_VEN
 ERR:
         MsgBox(Err.Description)
         Call SalvaInTxtComando(sql)
+        If InTrans Then Resume Annulla
         Resume Next
+Annulla:
+        On Error Resume Next
+        InTrans = False
+        rrcd4.CancelUpdate()
+        cn.RollbackTrans()
+        Call Close_rrcd()
     End Sub
 
     ''' <summary>
@@ -392,7 +404,7 @@ ERR:
         ' With a line selected, Yes opens M_Partitadoppia_Ripartisci. No, or no line, opens
         ' m_Ripartisci.
         If Not IsNt(Id_Transazione) Then
-            If MsgBox(S_AskDistrRiga, MsgBoxStyle.YesNo + MsgBoxStyle.Question + MsgBoxStyle.Critical) = MsgBoxResult.No Then
+            If MsgBox(S_AskDistrRiga, MsgBoxStyle.YesNo + MsgBoxStyle.Question) = MsgBoxResult.No Then
                 Call LoadForm("m_Ripartisci", True)
             Else
                 Call LoadForm("M_Partitadoppia_Ripartisci", True)
