@@ -451,25 +451,35 @@ pigrecuo:
 
         Loop
         objStreamReader.Close()
+        rs = Nothing
+        rrcd1.Close()
+        LeggiFE()
+        Exit Sub
 
-
-' This label is reached after the loop and also when adding a row fails. Either way the rows
-' written so far stay in the table, the recordset is released and LeggiFE still parses them.
+' This label is reached when adding a row fails. The message is shown, the file and the
+' recordset are released, the rows written so far are deleted (so the caller finds no records)
+' and LeggiFE is not run.
 ERR_UPDATED:
+        MsgBox(Err.Description)
+        objStreamReader.Close()
+        If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
         rs = Nothing
 
 
         ' rs was assigned this same recordset object, so closing rrcd1 here closes the recordset
         ' that was opened and filled through rs.
         rrcd1.Close()
+        cn.Execute("DELETE FROM " & NomeTabella)
 
-        LeggiFE()
         Exit Sub
-' If the file cannot be opened or read, the message is shown and execution continues with the
-' statement after the one that failed.
+' If the file cannot be opened or read, the message is shown, the file and the recordset are
+' released and LeggiFE is not run.
 ERR_CSV:
         MsgBox(Err.Description)
-        Resume Next
+        If objStreamReader IsNot Nothing Then objStreamReader.Close()
+        rs = Nothing
+        rrcd1.Close()
+        Exit Sub
 
     End Sub
 
