@@ -45,8 +45,8 @@ Check1:
 
                 p = InStr(1, Stringa, "<FatturaElettronicaHeader>")
                 If p = 0 Then
-                    If .EOF Then GoTo fineLettura
                     .MoveNext()
+                    If .EOF Then GoTo fineLettura
                     GoTo Check1
                 End If
 
@@ -194,14 +194,14 @@ errore:
                 If S Like "*</DatiCassaPrevidenziale>*" Then FE_Cassa = False
 
 
-                If S Like "*<\FatturaElettronicaHeader>*" Then FE_Header = False
-                If S Like "*<\IdTrasmittente>*" Then FE_IdInvia = False
-                If S Like "*<\CedentePrestatore>*" Then FE_For1 = False
-                If S Like "*<\CessionarioCommittente>*" Then FE_Cliente = False
+                If S Like "*</FatturaElettronicaHeader>*" Then FE_Header = False
+                If S Like "*</IdTrasmittente>*" Then FE_IdInvia = False
+                If S Like "*</CedentePrestatore>*" Then FE_For1 = False
+                If S Like "*</CessionarioCommittente>*" Then FE_Cliente = False
 
-                If S Like "*<\DatiGenerali>*" Then FE_DatiGen = False
-                If S Like "*<\DettaglioLinee>*" Then FE_Corpo = False
-                If S Like "*<\DatiRiepilogo>*" Then FE_Piede = False
+                If S Like "*</DatiGenerali>*" Then FE_DatiGen = False
+                If S Like "*</DettaglioLinee>*" Then FE_Corpo = False
+                If S Like "*</DatiRiepilogo>*" Then FE_Piede = False
 
 
                 If S Like "*<FatturaElettronicaHeader>*" Then FE_Header = True
