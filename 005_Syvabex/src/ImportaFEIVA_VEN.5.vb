@@ -42,10 +42,10 @@ Partial Public Class ImportaFEIVA_VEN
                 ' "22,00", which becomes 22.
                 C_RitFisc = Replace(SotituisciDes, ".", ",")
             End If
-            If Valore Like "*<AliquotaRitenuta>20.00</AliquotaRitenuta>*" Then
+            If Valore Like "*<AliquotaRitenuta>*</AliquotaRitenuta>*" Then
                 C_AliqRF = Replace(SotituisciDes, ".", ",")
             End If
-            If Valore Like "*<AliquotaRitenuta>20.00</AliquotaRitenuta>*" Then
+            If Valore Like "*<CausalePagamento>*</CausalePagamento>*" Then
                 C_CausRF = SotituisciDes
             End If
         End If
