@@ -77,8 +77,8 @@ Partial Public Class ImportaFEIVA_VEN
                     ' For example, a document dated in December of the previous year ends up
                     ' registered on Id_DataEsercizio.
                     If IsNt(Data.Text) = True And IsNt(DataDoc.Text) = False Then Data.Text = DataDoc.Text
-                    If CDate(Data.Text) < CDate(DataDoc.Text) Then Data.Text = DataDoc.Text
-                    If CDate(Data.Text) < Id_DataEsercizio Then Data.Text = Id_DataEsercizio ' la mette obbligatoriamente in base ediazione esercizio
+                    If IsDate(Data.Text) AndAlso IsDate(DataDoc.Text) AndAlso CDate(Data.Text) < CDate(DataDoc.Text) Then Data.Text = DataDoc.Text
+                    If IsDate(Data.Text) AndAlso CDate(Data.Text) < Id_DataEsercizio Then Data.Text = Id_DataEsercizio ' la mette obbligatoriamente in base ediazione esercizio
                     ' When the administrative site is not used separately, it follows the
                     ' competence site, but only when one is set.
                     If UsaSedeAmm() = False And IsNt(C_SedeComp) = False Then C_SedeAmm = C_SedeComp
@@ -146,8 +146,8 @@ Partial Public Class ImportaFEIVA_VEN
                     End If
                     ' An invalid report date, or one still equal to today, is replaced by the
                     ' registration date.
-                    If IsDate(Data_report.Text) = False Or CDate(Data_report.Text) = CDate(CStr(Today)) Then Data_report.Text = Data.Text
-                    Data_report.Text = C_Data
+                    If IsDate(Data_report.Text) = False OrElse CDate(Data_report.Text) = CDate(CStr(Today)) Then Data_report.Text = Data.Text
+                    If IsNt(Data_report.Text) Then Data_report.Text = C_Data
                     With Data_report : .Select(0, Len(.Text)) : End With
                 End If
             End If
