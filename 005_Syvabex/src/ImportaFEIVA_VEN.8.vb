@@ -41,10 +41,16 @@ Partial Public Class ImportaFEIVA_VEN
             sql = sql & DataGrid4.Rows(PosDgv1).Cells("id").Value
             ' A keyset cursor with a pessimistic lock on the single row lets the field be written
             ' back through the recordset.
-            rs.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-            rs.Fields(0).Value = DataGrid4.Rows(PosDgv1).Cells(NomeCella).Value
-            rs.Update()
-            rs.Close()
+            Try
+                rs.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+                rs.Fields(0).Value = DataGrid4.Rows(PosDgv1).Cells(NomeCella).Value
+                rs.Update()
+            Finally
+                If rs.State = ADODB.ObjectStateEnum.adStateOpen Then
+                    If rs.EditMode <> ADODB.EditModeEnum.adEditNone Then rs.CancelUpdate()
+                    rs.Close()
+                End If
+            End Try
             rs = Nothing
         End If
 
@@ -58,7 +64,7 @@ Partial Public Class ImportaFEIVA_VEN
     ''' </summary>
     Private Sub DataGrid4_DataError(sender As Object, e As DataGridViewDataErrorEventArgs) Handles DataGrid4.DataError
         Dim st As String
-        st = e.ToString
+        st = e.Exception.Message
         MsgBox(st)
 
         e.ThrowException = False
@@ -285,11 +291,12 @@ Partial Public Class ImportaFEIVA_VEN
                             cn.Execute(sql)
 
                             ' For example, Imposta 22.00 with QuotaDeduzione 40 gives 8.80. Rows
-                            ' with a zero or null share are not touched and keep their previous
-                            ' QuotaIvaDed.
+                            ' with a zero or null share are set to 0 by the statement after.
                             sql = "Update FE_Temp" & NomePc & " Set QuotaIvaDed = "
                             sql = sql & vbCrLf & " Round(Imposta * QuotaDeduzione  /100, 2)"
                             sql = sql & vbCrLf & " where NOT (QuotaDeduzione IS NULL or QuotaDeduzione =0)"
+                            cn.Execute(sql)
+                            sql = "Update FE_Temp" & NomePc & " Set QuotaIvaDed = 0 where QuotaDeduzione IS NULL or QuotaDeduzione =0"
                             cn.Execute(sql)
 
                             RidimensionaPiede()
