@@ -405,9 +405,10 @@ Errore:
     Private Sub CaricaDataReg()
         TblInput = " select UltimaDataAcquisti,UltimaDataAcquistir, UltimaDatavendite, UltimaDatavenditer from ivasezionale where id = " + CStr(Sezionale_Iva)
         rrcd0.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+        Try
         ' If the register id matches no row, Data keeps its current text.
         If rrcd0.EOF = False Then
-            If Tipoiva = "V" Or Tipoiva = "VR" Then
+            If Not (Tipoiva = "V" Or Tipoiva = "VR" Or Tipoiva = "VD") Then
                 If CDate(rrcd0.Fields.Item("UltimaDataAcquisti").Value) > CDate(rrcd0.Fields.Item("UltimaDataAcquistir").Value) Then
                     Data.Text = CStr(rrcd0.Fields.Item("UltimaDataAcquisti").Value)
                     Data_definitiva = CDate(Data.Text)
@@ -425,7 +426,9 @@ Errore:
                 End If
             End If
         End If
-        rrcd0.Close()
+        Finally
+            rrcd0.Close()
+        End Try
     End Sub
     ''' <summary>
     ''' Returns idconto from the first row read. For V, VR and VD the table is filtered to id 2; for
@@ -491,7 +494,7 @@ Errore:
             sql = sql + vbCrLf + "       Exists ( SELECT IdTipoAnagrafica   "
             sql = sql + vbCrLf + "                      FROM tipoanagrafica T  "
             sql = sql + vbCrLf + "                      INNER JOIN conti CO ON T.IDConto = CO.IdConto"
-            sql = sql + vbCrLf + "                      WHERE (CO.IdMastro = 3)"
+            sql = sql + vbCrLf + "                      WHERE (CO.IdMastro = 3) AND T.IdTipoAnagrafica = tipoanagrafica.IdTipoAnagrafica"
             sql = sql + vbCrLf + "               )"
             sql = sql + vbCrLf + " order by tipoanagrafe"
             CaricaCB(DataTipoAnagr, sql, "TipoAnagrafe", "IdTipoAnagrafica")
@@ -501,7 +504,7 @@ Errore:
             sql = sql + vbCrLf + "       Exists ( SELECT IdTipoAnagrafica   "
             sql = sql + vbCrLf + "                      FROM tipoanagrafica T  "
             sql = sql + vbCrLf + "                      INNER JOIN conti CO ON T.IDConto = CO.IdConto"
-            sql = sql + vbCrLf + "                      WHERE (CO.IdMastro = 2)"
+            sql = sql + vbCrLf + "                      WHERE (CO.IdMastro = 2) AND T.IdTipoAnagrafica = tipoanagrafica.IdTipoAnagrafica"
             sql = sql + vbCrLf + "               )"
             sql = sql + vbCrLf + " order by tipoanagrafe"
             CaricaCB(DataTipoAnagr, sql, "TipoAnagrafe", "IdTipoAnagrafica")
