@@ -137,7 +137,7 @@ Partial Public Class ImportaFEIVA_VEN
         ' Any line with a non-zero taxable amount but no VAT treatment blocks the import. Lines
         ' whose taxable amount is zero or NULL are exempt.
         With rrcd1
-            sql = "SELECT * FROM FE_Temp" & NomePc & " where Not IdTraiva > 0 And (ImponibileImporto <>0 ) And Not ImponibileImporto Is NULL"
+            sql = "SELECT * FROM FE_Temp" & NomePc & " where (IdTraiva Is NULL Or Not IdTraiva > 0) And (ImponibileImporto <>0 ) And Not ImponibileImporto Is NULL"
             .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If Not .EOF Then
                 .Close()
@@ -349,11 +349,11 @@ Partial Public Class ImportaFEIVA_VEN
             ColBLine.Width = 300
             DataGrid3.Columns("BLine").Visible = True
             ' The badge and VAT columns are added only together with the first account column.
+            AddComboIdTraiva()
             If L_BadgeCol Then
                 AddComboBadge()
                 FillCella()
             End If
-            AddComboIdTraiva()
         End If
 
     End Sub
