@@ -214,13 +214,19 @@ Partial Module ImportaInHq1
 
         Exit Sub
 
-' Resume Next continues after the failing statement. A bad row does not stop the loop, and the log
-' entry is still written.
+' An error ends the import without writing the log entry. Open recordsets and the connection are
+' closed first.
 ErroreModulo:
 
         MsgBox(Err.Description)
 
-        Resume Next
+        Resume Chiusura
+Chiusura:
+        On Error Resume Next
+        rrcd1.CancelUpdate()
+        If rrcd1.State = ADODB.ObjectStateEnum.adStateOpen Then rrcd1.Close()
+        If rrcd0.State = ADODB.ObjectStateEnum.adStateOpen Then rrcd0.Close()
+        If CnS.State = ADODB.ObjectStateEnum.adStateOpen Then CnS.Close()
     End Sub
     ''' <summary>
     ''' Copies resources whose ComodoAutoNumberSede is not yet in DbOut. The batch never deletes or
@@ -285,7 +291,12 @@ ErroreModulo:
             Resp = F_Coordinamento(Id_SedeGlobale)
 
             If Resp And Not Id_SedeGlobale = Id_sede Then
-                Ssql = Ssql & vbCrLf & " where idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
+                If Id_SedeGlobale = 1 Then
+                    Ssql = Ssql & vbCrLf & " and "
+                Else
+                    Ssql = Ssql & vbCrLf & " where "
+                End If
+                Ssql = Ssql & vbCrLf & " idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
 
             End If
 
@@ -339,6 +350,12 @@ ErroreModulo:
 
         MsgBox(Err.Description)
 
-        Resume Next
+        Resume Chiusura
+Chiusura:
+        On Error Resume Next
+        rrcd1.CancelUpdate()
+        If rrcd1.State = ADODB.ObjectStateEnum.adStateOpen Then rrcd1.Close()
+        If rrcd0.State = ADODB.ObjectStateEnum.adStateOpen Then rrcd0.Close()
+        If CnS.State = ADODB.ObjectStateEnum.adStateOpen Then CnS.Close()
     End Sub
 End Module
