@@ -94,7 +94,7 @@ Partial Module ImportaInHq1
 
             End If
 
-            Do While rrcd0.EOF = False
+            Do While rrcd0.State = ObjectStateEnum.adStateOpen AndAlso rrcd0.EOF = False
 
                 Ssql = "select * from "
                 Ssql = Ssql & vbCrLf & " BudgetPagamenti"
@@ -226,7 +226,7 @@ ErrGest:
 
             End If
 
-            Do While rrcd0.EOF = False
+            Do While rrcd0.State = ObjectStateEnum.adStateOpen AndAlso rrcd0.EOF = False
 
                 Ssql = "select * from "
                 Ssql = Ssql & vbCrLf & " BudgetRiepilogo"
