@@ -7,8 +7,9 @@ Partial Module ImportaInHq1
     ''' case.
     ''' </summary>
     Sub Import_BudgetsAttività(ByRef DbOut As String, ByRef DbSource As String)
-        ' Any error shows its message and resumes at the next statement, so a failing row does not
-        ' stop the loop and the log at the end is still written.
+        ' Any error shows its message. A row whose write fails is cancelled and skipped; other
+        ' errors resume at the next statement, so a failing row does not stop the loop and the log
+        ' at the end is still written.
         On Error GoTo errore
         Err.Clear()
 
@@ -177,12 +178,15 @@ Partial Module ImportaInHq1
                 Ssql = "select * from "
                 Ssql = Ssql & vbCrLf & " BudgetsAttività"
                 Ssql = Ssql & vbCrLf & " where "
-                ' Unlike the INSERT, this lookup matches on IdConto alone. IdConto is placed in
-                ' the SQL unquoted, so it must be numeric.
+                ' This lookup selects on IdConto; the rows are then scanned for the same IdContatto,
+                ' as in the INSERT. IdConto is placed in the SQL unquoted, so it must be numeric.
                 Ssql = Ssql & vbCrLf & " IdConto = " & rrcd0("idconto").Value
                 rrcd1.Open(Ssql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
-                ' A new row is added only when no target row has this IdConto. Otherwise the first
-                ' matching row is overwritten with the source values.
+                Do While rrcd1.State = ObjectStateEnum.adStateOpen AndAlso rrcd1.EOF = False AndAlso Convert.ToString(rrcd1("idContatto").Value) <> Convert.ToString(rrcd0("idContatto").Value)
+                    rrcd1.MoveNext()
+                Loop
+                ' A new row is added only when no target row has this IdConto and IdContatto pair.
+                ' Otherwise the matching row is overwritten with the source values.
                 If rrcd1.EOF Then
                     rrcd1.AddNew()
                 End If
@@ -254,6 +258,7 @@ Partial Module ImportaInHq1
 
                 rrcd1.Update()
                 rrcd1.Close()
+prossimo:
 
                 ' The counter restarts at 0 before a step would pass Maximum. This keeps the
                 ' progress bar value in its allowed range.
@@ -274,6 +279,11 @@ Partial Module ImportaInHq1
         Exit Sub
 errore:
         MsgBox(Err.Description)
+        If rrcd1 IsNot Nothing AndAlso rrcd1.State = ObjectStateEnum.adStateOpen AndAlso rrcd1.EditMode <> EditModeEnum.adEditNone Then
+            rrcd1.CancelUpdate()
+            rrcd1.Close()
+            Resume prossimo
+        End If
         Resume Next
     End Sub
 End Module
