@@ -3,11 +3,11 @@ Partial Module ImportaInHq1
     ''' <summary>
     ''' Copies BudgetsMae rows from DbSource into DbOut in one statement. When errorImp is True
     ''' after that, it copies row by row from the StringaSynchro database into cn. The
-    ''' synchronisation step is recorded in every case.
+    ''' synchronisation step is recorded only when no error occurs.
     ''' </summary>
     Public Sub Import_BudgetsMae(ByRef DbOut As String, ByRef DbSource As String)
-        ' Any error shows its message and resumes at the next statement. The procedure therefore
-        ' keeps going after a failed step and always reaches AggiornaSynchro.
+        ' Any error shows its message, closes what this procedure opened and leaves without
+        ' reaching AggiornaSynchro.
         On Error GoTo ImpExport
         Dim i As Double
         Dim Passo As Double
@@ -151,10 +151,11 @@ Partial Module ImportaInHq1
                 Ssql = "select * from "
                 Ssql = Ssql & vbCrLf & " BudgetsMae"
                 Ssql = Ssql & vbCrLf & " where "
-                ' Matches on IdConto alone, unlike the three-key test in the bulk insert. An
-                ' existing row with this IdConto is overwritten whatever its IdProgetto or
-                ' IdContatto.
+                ' Matches on IdConto, IdProgetto and IdContatto, like the three-key test in the bulk
+                ' insert.
                 Ssql = Ssql & vbCrLf & " IdConto = " & rrcd0.Fields("idconto").Value
+                Ssql = Ssql & vbCrLf & " and IdProgetto" & IIf(IsDBNull(rrcd0.Fields("idprogetto").Value), " IS NULL", " = " & rrcd0.Fields("idprogetto").Value)
+                Ssql = Ssql & vbCrLf & " and IdContatto" & IIf(IsDBNull(rrcd0.Fields("idcontatto").Value), " IS NULL", " = " & rrcd0.Fields("idcontatto").Value)
 
                 rrcd1.Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
@@ -224,14 +225,21 @@ Partial Module ImportaInHq1
 
             CnS.Close()
         End If
-        ' Runs on both paths, and also after errors because of Resume Next.
+        ' Runs on both paths when no error occurred.
         AggiornaSynchro(IdSource, "Import in " & DbOut & " Budget Globali", "")
         Exit Sub
 
 
 ImpExport:
         MsgBox(Err.Description)
-        Resume Next
+        Resume ImpFine
+ImpFine:
+        On Error Resume Next
+        rrcd1.CancelUpdate()
+        rrcd1.Close()
+        rrcd0.Close()
+        CnS.Close()
+        Err.Clear()
 
     End Sub
 
