@@ -7,6 +7,7 @@ Partial Module ImportaInHq1
     Public Sub Import_BudgetsMaeQuote(ByRef DbOut As String, ByRef DbSource As String)
         Dim mybarstep As Double
         Dim stepbar As Double
+        Dim updatefailed As Boolean
 
         ' Every error jumps to EE1. There the message is shown and Resume Next continues with the
         ' statement after the one that failed, so the loop goes on after a failing row.
@@ -215,6 +216,10 @@ Partial Module ImportaInHq1
 
             Ssql = "select * from BudgetsMaeQuote"
             rrcd0.Open(Ssql, CnS, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic, -1)
+            If rrcd0.State <> ADODB.ObjectStateEnum.adStateOpen Then
+                CnS.Close()
+                Exit Sub
+            End If
             If Not rrcd0.EOF Then
                 ImportaParziale.Comunica.Text = "BudgetsMaeQuote"
                 ImportaParziale.Refresh()
@@ -331,6 +336,10 @@ Partial Module ImportaInHq1
                 rrcd1!QuotaAltri12 = rrcd0!QuotaAltri12
 
                 rrcd1.Update()
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then
+                    rrcd1.CancelUpdate()
+                    updatefailed = True
+                End If
                 rrcd1.Close()
 
                 ' The bar wraps to 0 before the sum passes Maximum, because a ProgressBar throws
@@ -347,9 +356,12 @@ Partial Module ImportaInHq1
             CnS.Close()
         End If
 
-        ' The log entry is written on both paths, and also after errors that were resumed past. It
+        ' The log entry is written on both paths, and also after errors that were resumed past,
+        ' except when a row update in the fallback failed. It
         ' uses the module-level IdSource, which must be set before the call.
-        AggiornaSynchro(IdSource, "Import in " & DbOut & " Budget Mae - Quote", "")
+        If Not updatefailed Then
+            AggiornaSynchro(IdSource, "Import in " & DbOut & " Budget Mae - Quote", "")
+        End If
 
         Exit Sub
 EE1:
