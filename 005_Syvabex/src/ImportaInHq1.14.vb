@@ -149,11 +149,17 @@ Partial Module ImportaInHq1
         AggiornaSynchro(IdSource, "Import in " & DbOut & " Budget Vendite Incassi")
 
         Exit Sub
-' Resume Next goes on with the statement after the failing one. So one bad row does not stop the
-' loop, and AggiornaSynchro still runs after an error.
+' An error stops the import here. Open recordsets and the sync connection are closed, and
+' AggiornaSynchro does not run after an error.
 err_import_BudgetVenditeIncassi:
         MsgBox(Err.Description)
-        Resume Next
+        If rrcd1.State <> ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        If rrcd0.State <> ObjectStateEnum.adStateClosed Then rrcd0.Close()
+        If CnS.State <> ObjectStateEnum.adStateClosed Then CnS.Close()
+        Exit Sub
     End Sub
 
     ''' <summary>
@@ -280,10 +286,16 @@ err_import_BudgetVenditeIncassi:
         AggiornaSynchro(IdSource, "Import in " & DbOut & " Budget Vendite Mensili")
 
         Exit Sub
-' Resume Next keeps the loop and the sync log going after an error.
+' An error stops the import here, closes what is open and skips the sync log.
 err_import_BudgetVenditeMensili:
         MsgBox(Err.Description)
-        Resume Next
+        If rrcd1.State <> ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        If rrcd0.State <> ObjectStateEnum.adStateClosed Then rrcd0.Close()
+        If CnS.State <> ObjectStateEnum.adStateClosed Then CnS.Close()
+        Exit Sub
     End Sub
 
 End Module
