@@ -182,9 +182,11 @@ Partial Module ImportaInHq1
                 Ssql = Ssql & vbCrLf + " bustedettaglio"
                 Ssql = Ssql & vbCrLf + " where idsedelocale=" & C_Sede
 
-                ' An existing row for this site and slip is overwritten in place. Otherwise a new
-                ' row is added. If several rows match, only the first one opened is written.
+                ' An existing row for this site, slip and ComodoAutoNumberSede is overwritten in
+                ' place. Otherwise a new row is added. If several rows match, only the first one
+                ' opened is written.
                 Ssql = Ssql & vbCrLf + " AND IdBusta=" & rrcd0.Fields("IdBusta").Value
+                Ssql = Ssql & vbCrLf + " AND ComodoAutoNumberSede=" & rrcd0.Fields("ComodoAutoNumberSede").Value
 
                 ' Rows are read through CnS and written through cn. Both connections must be open
                 ' while the loop runs.
@@ -236,7 +238,13 @@ Partial Module ImportaInHq1
         Exit Sub
 MyEr:
         MsgBox(Err.Description)
-        Resume Next
+        If rrcd1.State <> ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        If rrcd0.State <> ObjectStateEnum.adStateClosed Then rrcd0.Close()
+        If CnS.State <> ObjectStateEnum.adStateClosed Then CnS.Close()
+        Exit Sub
 
     End Sub
     ''' <summary>
@@ -391,9 +399,11 @@ MyEr:
         Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
             Ssql = "select * from "
             Ssql = Ssql & vbCrLf + " BustePagaIrpef"
-            ' Unlike the detail pass, this lookup matches on idbusta alone, not on the site. A row
-            ' for the same slip from another site would be overwritten.
+            ' Like the detail pass, this lookup matches on the site and on ComodoAutoNumberSede
+            ' as well as on idbusta.
             Ssql = Ssql & vbCrLf + " where idbusta=" & rrcd0.Fields("idbusta").Value
+            Ssql = Ssql & vbCrLf + " AND idsedelocale=" & C_Sede
+            Ssql = Ssql & vbCrLf + " AND ComodoAutoNumberSede=" & rrcd0.Fields("ComodoAutoNumberSede").Value
 
             rrcd1.Open(Ssql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
@@ -427,7 +437,13 @@ MyEr:
         Exit Sub
 MyEr:
         MsgBox(Err.Description)
-        Resume Next
+        If rrcd1.State <> ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        If rrcd0.State <> ObjectStateEnum.adStateClosed Then rrcd0.Close()
+        If CnS.State <> ObjectStateEnum.adStateClosed Then CnS.Close()
+        Exit Sub
 
     End Sub
 End Module
