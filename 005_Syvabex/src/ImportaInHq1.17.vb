@@ -522,7 +522,7 @@ Partial Module ImportaInHq1
         Exit Sub
 errori:
         MsgBox(Err.Description)
-        SalvaInTxtComando(sql)
+        SalvaInTxtComando(Ssql)
         Resume Next
     End Sub
 End Module
