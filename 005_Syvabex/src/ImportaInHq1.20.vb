@@ -219,11 +219,11 @@ Public Sub Import_Cespiti(ByRef DbOut As String, ByRef DbSource As String)
         AggiornaSynchro(IdSource, "Import in " & DbOut & " Cespiti", "")
     Next
     Exit Sub
-' Each error shows a message and carries on with the next statement, so one bad row does not stop
-' the import. A failed Open can raise further messages on the lines that use it.
+' Each error shows a message, closes what is still open and stops the import, so no later row is
+' written through a closed or half-edited recordset.
 errori:
     MsgBox(Err.Description, MsgBoxStyle.OkOnly)
-    Resume Next
+    ChiudiRecordsetImportHq1()
 End Sub
 
 ''' <summary>
@@ -350,7 +350,7 @@ Public Sub Import_CespitiAmmortamenti(ByRef DbOut As String, ByRef DbSource As S
     Exit Sub
 errori:
     MsgBox(Err.Description, MsgBoxStyle.OkOnly)
-    Resume Next
+    ChiudiRecordsetImportHq1()
 
 End Sub
 
