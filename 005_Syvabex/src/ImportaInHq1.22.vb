@@ -60,7 +60,7 @@ Partial Module ImportaInHq1
         Dim comodo2 As Double = F_Coordinamento(Id_SedeGlobale)
         ' When F_Coordinamento is nonzero and the global site is not this site, rows of local site
         ' 1 and of the global site itself are left out.
-        If comodo2 And Id_SedeGlobale <> Id_sede Then
+        If comodo2 And Id_SedeGlobale <> Id_sede And Id_SedeGlobale <> 1 Then
             Ssql = Ssql & vbNewLine & " where idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
         End If
         rrcd0.Open(Ssql, CnS, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
@@ -80,7 +80,7 @@ Partial Module ImportaInHq1
             ImportaParziale.ProgressBar1.Value = prev
         End If
 
-        Do While rrcd0.EOF = False
+        Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd0.EOF = False
             Ssql = "select * from "
             Ssql = Ssql & vbNewLine & " CespitiProceduraAcquisti"
             Ssql = Ssql & vbNewLine & " where "
@@ -238,7 +238,7 @@ ImportErr:
         ' inserted on every run. The delete below removes them again.
         Ssql = Ssql & vbNewLine & " DES_COMUNE = [" & DbSource & "].[dbo].[comuni].DES_COMUNE"
         Ssql = Ssql & vbNewLine & " AND "
-        Ssql = Ssql & vbNewLine & " IdStato = [" & DbSource & "].[dbo].[comuni].IdStato"
+        Ssql = Ssql & vbNewLine & " (IdStato = [" & DbSource & "].[dbo].[comuni].IdStato OR (IdStato IS NULL AND [" & DbSource & "].[dbo].[comuni].IdStato IS NULL))"
         Ssql = Ssql & vbNewLine & ")"
 
         CreaEseguiSpImport(Ssql)
