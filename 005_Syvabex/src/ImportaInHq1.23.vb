@@ -95,7 +95,7 @@ Partial Module ImportaInHq1
                 Ssql = Ssql & vbCrLf & " idsedelocale > 1"
             End If
             If F_Coordinamento(Id_SedeGlobale) And Not Id_SedeGlobale = Id_sede Then
-                Ssql = Ssql & vbCrLf & " where idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
+                Ssql = Ssql & vbCrLf & If(Id_SedeGlobale = 1, " and ", " where ") & "idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
             End If
 
             ' rrcd0 reads through CnS, while rrcd1 below looks up and writes through cn. The
@@ -236,7 +236,7 @@ errori:
             Ssql = Ssql & vbCrLf & " idsedelocale > 1"
         End If
         If F_Coordinamento(Id_SedeGlobale) And Not Id_SedeGlobale = Id_sede Then
-            Ssql = Ssql & vbCrLf & " where idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
+            Ssql = Ssql & vbCrLf & If(Id_SedeGlobale = 1, " and ", " where ") & "idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
         End If
 
         rrcd0.Open(Ssql, CnS, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
@@ -334,7 +334,7 @@ errori:
                 Ssql = Ssql & vbCrLf & " idsedelocale > 1"
             End If
             If F_Coordinamento(Id_SedeGlobale) And Not Id_SedeGlobale = Id_sede Then
-                Ssql = Ssql & vbCrLf & " where idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
+                Ssql = Ssql & vbCrLf & If(Id_SedeGlobale = 1, " and ", " where ") & "idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
             End If
 
             rrcd0.Open(Ssql, CnS, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
