@@ -171,6 +171,7 @@ Partial Module ImportaInHq1
                 ImportaParziale.ProgressBar1.Value = Passo_attuale
             End If
             ' rrcd1 is reopened with a new query on every pass, so it must be closed first.
+            If rrcd1.State = ObjectStateEnum.adStateOpen AndAlso rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
             rrcd1.Close()
             rrcd0.MoveNext()
         End While
@@ -222,6 +223,7 @@ Partial Module ImportaInHq1
                 End If
                 ImportaParziale.ProgressBar1.Value = Passo_attuale
             End If
+            If rrcd1.State = ObjectStateEnum.adStateOpen AndAlso rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
             rrcd1.Close()
             rrcd0.MoveNext()
         End While
@@ -231,7 +233,7 @@ edr0:
         ' The current source row is shown one field per message box before the error text, so the
         ' user can see which contact failed.
         For i = 0 To rrcd0.Fields.Count - 1
-            MsgBox(rrcd0.Fields(i).Value)
+            MsgBox(Convert.ToString(rrcd0.Fields(i).Value))
         Next i
         MsgBox(Err.Description)
         ' Execution resumes at the statement after the one that failed. A bad field or record is
