@@ -328,7 +328,7 @@ Partial Module ImportaInHq1
         On Error Resume Next
 
         sql = " DROP PROCEDURE Sp_ExpTabella" & NomePc & vbCrLf
-        cn_Synchro.Execute(Ssql)
+        cn_Synchro.Execute(sql)
 
         Exit Sub
         Resume Next
