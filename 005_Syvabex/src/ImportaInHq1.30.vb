@@ -76,7 +76,7 @@ Gest_Err:
         ' The ALTER fails once the column exists. Resume Next lets that error pass, so repeated
         ' runs go on to the insert that reads DataDefPSlip.
         On Error Resume Next
-        Ssql = Ssql & vbCrLf & " ALTER TABLE elencosedi ADD DataDefPSlip smalldatetime NULL"
+        Ssql = vbCrLf & " ALTER TABLE elencosedi ADD DataDefPSlip smalldatetime NULL"
         cn_Synchro.Execute(Ssql)
 
         On Error GoTo Gest_Err
