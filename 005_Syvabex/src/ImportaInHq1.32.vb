@@ -314,9 +314,12 @@ Resume Next
             Ssql = "select * from NotaDettaglio"
             Ssql = Ssql & vbCrLf & " where "
             Ssql = Ssql & vbCrLf & " idnota  > " & 19999999999.0
+            Ssql = Ssql & vbCrLf & " order by IdNota, idAutonumber"
             rrcd0.Open(Ssql, CnS, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             Dim v1 As Double
             Dim v2 As Double
+            Dim NotaPrec As Double
+            Dim Riga As Integer
             If Not rrcd0.EOF Then
                 ImportaParziale.Comunica.Text = "NotaDettaglio"
                 ImportaParziale.Refresh()
@@ -328,12 +331,20 @@ Resume Next
                 ImportaParziale.ProgressBar1.Value = v2
             End If
             Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
+                ' IdNotaDettaglio is 0 on every line, so the n-th detail line of a note is written
+                ' over the n-th row the target holds for that note, or added as a new row.
+                If rrcd0.Fields("IDNota").Value <> NotaPrec Then Riga = 0
+                NotaPrec = rrcd0.Fields("IDNota").Value
                 Ssql = "select * from "
                 Ssql = Ssql & vbCrLf & " NotaDettaglio"
                 Ssql = Ssql & vbCrLf & " where "
-                ' The target row is looked up by IdNota alone, not by IdNotaDettaglio.
                 Ssql = Ssql & vbCrLf & " IdNota = " & rrcd0.Fields("IDNota").Value
+                Ssql = Ssql & vbCrLf & " order by idAutonumber"
                 rrcd1.Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+                For k As Integer = 1 To Riga
+                    If Not rrcd1.EOF Then rrcd1.MoveNext()
+                Next
+                Riga = Riga + 1
                 If rrcd1.EOF Then
                     rrcd1.AddNew()
                 End If
