@@ -85,10 +85,10 @@ Partial Module ImportaInHq1
             If Not .EOF Then
                 If Not IsDBNull(.Fields("data").Value) Then
                     DataEsc_finale = .Fields("data").Value
+                Else
+                    DataEsc_finale = DateSerial(Year(Today), 12, 31)
                 End If
             End If
-
-            DataEsc_finale = DateSerial(Year(Today), 12, 31)
 
             .Close()
         End With
