@@ -73,6 +73,7 @@ Partial Module ImportaInHq1
         Ssql = Ssql & vbCrLf & " , IdBilETSP"
         Ssql = Ssql & vbCrLf & " , IdEconP  "
         Ssql = Ssql & vbCrLf & " , IDGruppiP  "
+        Ssql = Ssql & vbCrLf & " , DValuta, AValuta, DContab, AContab "
         Ssql = Ssql & vbCrLf & " )"
         ' INSERT ... SELECT matches columns by position, so this list must stay in the same order
         ' and length as the column list above.
@@ -131,6 +132,7 @@ Partial Module ImportaInHq1
         Ssql = Ssql & vbCrLf & " , IdBilETSP"
         Ssql = Ssql & vbCrLf & " , IdEconP  "
         Ssql = Ssql & vbCrLf & " , IDGruppiP  "
+        Ssql = Ssql & vbCrLf & " , DValuta, AValuta, DContab, AContab "
 
         Ssql = Ssql & vbCrLf & " from [" & Replace(DbSource, "]", "]]") & "].[dbo].[partitadoppiaExtra]"
         Ssql = Ssql & vbCrLf & " where "
@@ -155,7 +157,7 @@ Partial Module ImportaInHq1
         Ssql = Ssql & vbCrLf & ")"
 
         CreaEseguiSpImport(Ssql)
-        ' Fallback path. It reads from the StringaSynchro connection without the idsedelocale
+        ' Fallback path. It reads from the StringaSynchro connection with the same idsedelocale
         ' filters used in the bulk insert.
         If errorImp = True Then
             CnS.Open(StringaSynchro, "", "", -1)
@@ -165,6 +167,13 @@ Partial Module ImportaInHq1
             Vlprogrend = 0
 
             Ssql = "select * from partitadoppiaExtra"
+            Ssql = Ssql & vbCrLf & " where 1 = 1 "
+            If Id_SedeGlobale = 1 Then
+                Ssql = Ssql & vbCrLf & " and idsedelocale > 1 "
+            End If
+            If F_Coordinamento(Id_SedeGlobale) And Id_SedeGlobale <> Id_sede Then
+                Ssql = Ssql & vbCrLf & " and idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
+            End If
             Ssql = Ssql & vbCrLf & " order by "
             ' Ordering by the key keeps rows that share a key next to each other, which the
             ' duplicate handling below depends on.
@@ -246,7 +255,7 @@ Partial Module ImportaInHq1
                     rrcd1("Seleziona").Value = rrcd0("Seleziona").Value
                     rrcd1("Badge").Value = rrcd0("Badge").Value
                     rrcd1("idorigine").Value = rrcd0("idorigine").Value
-                    ' These four columns are copied here but are not part of the set-based insert.
+                    ' These four columns are copied here as in the set-based insert.
                     rrcd1("DValuta").Value = rrcd0("DValuta").Value
                     rrcd1("AValuta").Value = rrcd0("AValuta").Value
                     rrcd1("DContab").Value = rrcd0("DContab").Value
