@@ -140,6 +140,14 @@ Partial Module ImportaInHq1
         Exit Sub
 Errore:
         MsgBox(Err.Description)
-        Resume Next
+        Resume Chiudi
+Chiudi:
+        On Error Resume Next
+        If rrcd1.State <> ObjectStateEnum.adStateClosed Then
+            rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        If rrcd0.State <> ObjectStateEnum.adStateClosed Then rrcd0.Close()
+        If errorImp And CnS.State <> ObjectStateEnum.adStateClosed Then CnS.Close()
     End Sub
 End Module
