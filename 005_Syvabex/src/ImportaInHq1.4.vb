@@ -14,8 +14,8 @@ Partial Module ImportaInHq1
         CnS.Open(StringaSynchro)
         Ssql = "select idsedelocale from Acquisti "
         Ssql = Ssql & vbCrLf & " where "
-        ' Only branches with purchases dated after F_DataBilancio are listed. The non-global case
-        ' further narrows this to the local branch.
+        ' Only branches with purchases dated after F_DataBilancio are listed. The global branch 1
+        ' further narrows this to Id_sede, the branch of the restored database.
         Ssql = Ssql & vbCrLf & "  dataTransazione  > " & StringaData(F_DataBilancio)
         If Id_SedeGlobale = 1 Then
             Ssql = Ssql & vbCrLf & " and idsedelocale  = " & Id_sede
@@ -274,10 +274,15 @@ Partial Module ImportaInHq1
 errore_locale:
         MsgBox(Err.Description)
 
-        ' Every error shows a message and execution resumes at the following statement. A failed
-        ' open, insert or update does not stop the branch loop, and the log entry below is still
-        ' written.
-        Resume Next
+        ' Every error shows a message and stops the import. Open recordsets and the connection are
+        ' closed, and no log entry is written for the branch that failed.
+        If rrcd1.State <> ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        If rrcd0.State <> ObjectStateEnum.adStateClosed Then rrcd0.Close()
+        If CnS.State <> ObjectStateEnum.adStateClosed Then CnS.Close()
+        Exit Sub
     End Sub
 
 End Module
