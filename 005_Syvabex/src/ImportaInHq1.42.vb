@@ -102,9 +102,15 @@ Partial Module ImportaInHq1
 errori:
 
         MsgBox(Err.Description)
-        ' After the message the code resumes at the next statement, so the synchronization step is
-        ' still recorded.
-        Resume Next
+        ' After the message the open objects are closed and the sub ends, so the synchronization step is
+        ' not recorded.
+        If rrcd1.State = ADODB.ObjectStateEnum.adStateOpen Then
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        If rrcd0.State = ADODB.ObjectStateEnum.adStateOpen Then rrcd0.Close()
+        If CnS.State = ADODB.ObjectStateEnum.adStateOpen Then CnS.Close()
+        Exit Sub
 
 
     End Sub
