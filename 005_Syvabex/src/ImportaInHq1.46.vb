@@ -184,7 +184,7 @@ Partial Module ImportaInHq1
             ImportaParziale.ProgressBar1.Value = indice
         End If
 
-        Do While rrcd0.EOF = False
+        Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd0.EOF = False
 
 
             Ssql = "select * from "
