@@ -62,7 +62,7 @@ Partial Module ImportaInHq1
                 rrcd0.MoveFirst()
                 ImportaParziale.ProgressBar1.Value = quanti
             End If
-            Do While Not rrcd0.EOF
+            Do While rrcd0.State <> ObjectStateEnum.adStateClosed AndAlso Not rrcd0.EOF
                 Ssql = "select * from "
                 Ssql = Ssql & vbCrLf & " ProgettiTitoli"
                 Ssql = Ssql & vbCrLf & " where "
@@ -234,7 +234,7 @@ VediErrore:
                     rrcd0.MoveFirst()
                     ImportaParziale.ProgressBar1.Value = quanti
                 End If
-                Do While Not rrcd0.EOF
+                Do While rrcd0.State <> ObjectStateEnum.adStateClosed AndAlso Not rrcd0.EOF
                     Ssql = "select * from "
                     Ssql = Ssql & vbCrLf & " ProgettiTransfers"
                     Ssql = Ssql & vbCrLf & " where "
