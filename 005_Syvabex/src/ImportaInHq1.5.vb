@@ -8,8 +8,9 @@ Partial Module ImportaInHq1
     ''' </summary>
     Public Sub Import_AcquistiPagamenti(ByRef DbOut As String, ByRef DbSource As String, ByRef C_Sede As Double)
         Dim tmpData As Date
-        ' Any error shows its message and execution resumes at the next statement. A failed row
-        ' does not stop the loop, and the synchro log is still updated.
+        ' Any error shows its message. Before the per-row pass execution resumes at the next
+        ' statement. An error in the per-row pass closes the recordsets and leaves without
+        ' updating the synchro log.
         On Error GoTo errori1
 
         Err.Clear()
@@ -192,6 +193,17 @@ Partial Module ImportaInHq1
         Exit Sub
 errori1:
         MsgBox(Err.Description)
+        If rrcd0.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
+                If Not rrcd1.EOF AndAlso rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then
+                    rrcd1.CancelUpdate()
+                End If
+                rrcd1.Close()
+            End If
+            rrcd0.Close()
+            CnS.Close()
+            Exit Sub
+        End If
         Resume Next
     End Sub
     ''' <summary>
