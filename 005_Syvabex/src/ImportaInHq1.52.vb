@@ -350,11 +350,16 @@ Partial Module ImportaInHq1
             AggiornaSynchro(IdSource, "Import in " & DbOut & " Trasferimenti e Cambi Valuta", "")
         Next
         Exit Sub
-' The message is shown and Resume Next carries on at the statement after the failing one. A
-' failing statement therefore does not stop the remaining records or offices.
+' The message is shown and the routine stops after closing whatever was left open. A failing
+' statement therefore stops the remaining records and offices.
 errori:
         MsgBox(Err.Description)
-        Resume Next
+        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        If rrcd0.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd0.Close()
+        If CnS.State <> ADODB.ObjectStateEnum.adStateClosed Then CnS.Close()
     End Sub
 
 End Module
