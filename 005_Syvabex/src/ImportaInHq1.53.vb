@@ -136,11 +136,21 @@ Partial Module ImportaInHq1
 
         Call AggiornaSynchro(IdSource, "Import in " & DbOut & " Valute", "")
         Exit Sub
-' Each error is shown and execution resumes at the next statement, so one failing row does not
-' stop the loop.
+' Each error is shown, then the open recordsets and CnS are closed and the import of this table
+' stops.
 Trappola:
         MsgBox(Err.Description)
-        Resume Next
+        If rrcd3.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd3.Close()
+        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        If rrcd0.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            If rrcd0.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd0.CancelUpdate()
+            rrcd0.Close()
+        End If
+        If CnS.State <> ADODB.ObjectStateEnum.adStateClosed Then CnS.Close()
+        Exit Sub
 
     End Sub
 
