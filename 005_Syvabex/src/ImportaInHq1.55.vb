@@ -20,7 +20,7 @@ Partial Module ImportaInHq1
         On Error GoTo ErroreConnessione
 
         ' Commandtimeout=0 keeps long cross-database statements from being cut off. A failure
-        ' shows the message, saves Ssql and continues at L0.
+        ' shows the message, saves Ssql and ends the procedure.
         cn.Close()
         cn.Open(ConnServer & ";Commandtimeout=0;database=" & Nome_Db)
 L0:
@@ -411,15 +411,15 @@ L0:
                         ' 16th; if c_Data is the last day of a month, it is the 1st of the next
                         ' month. FineMese takes day 0 of the following month, which is the last
                         ' day of c_Data's month. The loop then deletes one month per pass while
-                        ' FineMese is on or before the last date, so a month ending after that
-                        ' date is left untouched.
+                        ' DataTrattamento is on or before the last date, so the month holding
+                        ' that date is deleted too.
                         DataTrattamento = DateSerial(Year(c_Data), Month(c_Data), Day(c_Data) + 1)
                         'questa è l'ultima data dell' ultimo mese inserito           
                         FineMese = DateSerial(Year(c_Data), Month(c_Data) + 1, 0)
 
                         'posso cancella anno,mese corrente
 
-                        While Not FineMese > UltimaDataTransazioneDef
+                        While Not DataTrattamento > UltimaDataTransazioneDef
                             'DATATRATTAMENTO ES 01/01/2005
                             '  	-1- 	delete from partitadoppiadef where data =[2015-05]
                             Ssql = "delete from [" & DbOut & "].[dbo].[partitadoppia]"
@@ -443,7 +443,7 @@ L0:
                                         If Id_sede = Id_SedeGlobale And IdSource = 1 Then
                                             If c_Data < F_DataEsercizio() Then
                                                 'non faccio niente
-                                                Exit Sub
+                                                Exit While
                                             Else
                                                 Ssql = Ssql & vbCrLf & " dataTransazione  between  " & StringaData(F_DataEsercizio()) & " AND " & StringaData(c_Data)
                                             End If
@@ -546,11 +546,11 @@ Errore:
         'sicurezzadef
         SalvaInTxtComando(Ssql)
         Resume Next
-' This is reached only from errors raised before the switch to Errore. Resuming at L0 goes on to
-' create the table without reopening the connection.
+' This is reached only from errors raised before the switch to Errore. The procedure ends here,
+' since the connection could not be reopened.
 ErroreConnessione:
         MsgBox(Err.Description)
         SalvaInTxtComando(Ssql)
-        Resume L0
+        Exit Sub
     End Sub
 End Module
