@@ -132,8 +132,8 @@ L1:
         Dim singola_barra As Double
         Dim conta_barre As Double
 
-        ' On any error the message is shown and Resume Next continues with the following
-        ' statement, so later steps and the final log entry still run after a failure.
+        ' On any error the message is shown, the open recordsets and CnS are closed, and the
+        ' import stops without writing the final log entry.
         On Error GoTo L0
         Err.Clear()
 
@@ -184,9 +184,11 @@ L1:
             Ssql = "select * from "
             Ssql = Ssql & vbCrLf & " AreeGeograficheSede"
             Ssql = Ssql & vbCrLf & " where "
-            ' Local rows are matched by IdAreaGeo alone: if none matches a row is added, otherwise
-            ' the first match is overwritten with the source values.
+            ' Local rows are matched by (IdAreaGeo, IdSede): if none matches a row is added, otherwise
+            ' the match is overwritten with the source values.
             Ssql = Ssql & vbCrLf & " IdAreaGeo = " & rrcd0.Fields("IdAreaGeo").Value
+            Ssql = Ssql & vbCrLf & " and "
+            Ssql = Ssql & vbCrLf & " IdSede = " & rrcd0.Fields("IdSede").Value
             rrcd1.Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If rrcd1.EOF Then
                 rrcd1.AddNew()
@@ -222,7 +224,12 @@ L1:
         Exit Sub
 L0:
         MsgBox(Err.Description)
-        Resume Next
+        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        If rrcd0.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd0.Close()
+        If CnS.State <> ADODB.ObjectStateEnum.adStateClosed Then CnS.Close()
     End Sub
 
 
@@ -388,8 +395,8 @@ L0:
             Ssql = Ssql & vbCrLf & " AreeStati"
             Ssql = Ssql & vbCrLf & " where "
             ' Both keys are joined in unquoted, so they must be numeric; a Null key leaves
-            ' "IdStato = " incomplete, the open fails, and the error handler reports it and moves
-            ' on.
+            ' "IdStato = " incomplete, the open fails, and the error handler reports it and stops
+            ' the import.
             Ssql = Ssql & vbCrLf & " IdStato = " & rrcd0.Fields("IdStato").Value
             Ssql = Ssql & vbCrLf & " and "
             Ssql = Ssql & vbCrLf & " idsede = " & rrcd0.Fields("idsede").Value
@@ -420,7 +427,12 @@ L0:
         Exit Sub
 L0:
         MsgBox(Err.Description)
-        Resume Next
+        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        If rrcd0.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd0.Close()
+        If CnS.State <> ADODB.ObjectStateEnum.adStateClosed Then CnS.Close()
     End Sub
 
 
