@@ -61,7 +61,7 @@ Partial Module ImportaInHq1
                 Ssql = Ssql & vbCrLf & " idsedelocale > 1"
             End If
             If F_Coordinamento(Id_SedeGlobale) And Id_SedeGlobale <> Id_sede Then
-                Ssql = Ssql & vbCrLf & " where idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
+                Ssql = Ssql & vbCrLf & If(Id_SedeGlobale = 1, " and", " where") & " idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
             End If
 
 
@@ -83,7 +83,7 @@ Partial Module ImportaInHq1
                 Ssql = Ssql & vbCrLf & " BilancioMastri"
                 Ssql = Ssql & vbCrLf & " where "
                 ' Quotes are doubled so the value stays inside the string literal.
-                Ssql = Ssql & vbCrLf & " TipoConto like '" & Replace(rrcd0.Fields("TipoConto").Value & "", "'", "''") & "'"
+                Ssql = Ssql & vbCrLf & " TipoConto = '" & Replace(rrcd0.Fields("TipoConto").Value & "", "'", "''") & "'"
                 rrcd1.Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                 ' If a row matches, the first match is overwritten with the source values;
                 ' otherwise a new row is added.
