@@ -181,7 +181,7 @@ Partial Module ImportaInHq1
             End If
             'devo iserire una parte per il coordinamaneto per importare solo le sedi non coordinate
             If F_Coordinamento(Id_SedeGlobale) And Id_SedeGlobale <> Id_sede Then
-                Ssql = Ssql & vbCrLf & " where idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
+                Ssql = Ssql & vbCrLf & If(Id_SedeGlobale = 1, " and ", " where ") & "idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
             End If
             'fine parte sincronizzazione
 
