@@ -415,9 +415,9 @@ errDett:
         Exit Sub
 errDett:
         MsgBox(Err.Description)
-        Resume Next
-
+        If cn_Synchro.State <> ObjectStateEnum.adStateClosed Then cn_Synchro.Close()
         Call Close_rrcd()
+        Exit Sub
     End Sub
 
 End Class
