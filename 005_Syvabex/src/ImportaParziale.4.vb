@@ -10,9 +10,10 @@ Partial Friend Class ImportaParziale
     Public WithEvents Elenco As DataTable
 
     Private Sub Ridimensiona()
-        ' Any failure here, including a missing column index, is skipped silently and the next
-        ' statement runs.
-        On Error Resume Next
+        ' Any failure here, including a missing column index, shows its message once, saves the
+        ' query text, and the next statement runs.
+        On Error GoTo Errore
+        Dim Segnalato As Boolean
         ' The column order here fixes the grid indexes used below: 0 IDAutonumber, 1 Descrizione,
         ' 2 SelBudget, 3 FieldPrev, 4 FieldPrevHQ, 5 and 6 the language columns, 7 Curr, 8 to 13
         ' the amounts, 14 and 15 the row counts, and 16 onward hidden. Inserting or reordering a
@@ -282,6 +283,9 @@ Partial Friend Class ImportaParziale
             DataGrid1.Rows(PosDgv1).Selected = True
         End If
         Exit Sub
+Errore:
+        If Not Segnalato Then MsgBox(Err.Description) : SalvaInTxtComando(sql)
+        Segnalato = True
         Resume Next
 
     End Sub
