@@ -53,10 +53,13 @@ Partial Friend Class Iva_Visualizza
 
         End If
 
+        s_Dare_euro.Text = ""
+        S_Avere_Euro.Text = ""
+
         rrcd0.Open(TblInput, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
-        ' If the sums come back empty or an error is raised, it is skipped and the boxes keep
-        ' their earlier text.
+        ' If the sums come back empty or an error is raised, it is skipped and the boxes stay
+        ' empty.
         On Error Resume Next
         rrcd0.MoveFirst()
         s_Dare_euro.Text = FormatNumber(rrcd0.Fields("eurodare").Value, 2, TriState.False, TriState.UseDefault, TriState.UseDefault)
