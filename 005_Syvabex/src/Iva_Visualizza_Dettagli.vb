@@ -68,9 +68,8 @@ Friend Class Iva_Visualizza_Dettagli
 	End Sub
 
     Private Sub Ridimensiona()
-        ' Any failure, including the query, is skipped silently, and the form can end up with an
-        ' empty or partly set-up grid.
-        On Error Resume Next
+        ' Any failure, including the query, stops the grid set-up and is reported to the user.
+        On Error GoTo ErroreCaricamento
 
         sql = " SELECT "
         sql = sql & vbCrLf & " ISE.id AS IDSez"
@@ -271,6 +270,10 @@ Friend Class Iva_Visualizza_Dettagli
             DataGrid1.Rows(PosDgv1).Selected = True
         End If
         On Error Resume Next
+        Exit Sub
+ErroreCaricamento:
+        Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation)
     End Sub
 
     Private Sub Iva_Visualizza_Dettagli_FormClosed(ByVal eventSender As System.Object, ByVal Modalita As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
