@@ -38,7 +38,7 @@ Friend Class TraivaCorrispettivi
 		
 		Dim NonDb As Boolean
 		
-		NonDb = IsDBNull(C_traiva)
+		NonDb = (C_traiva = 0)
 		If NonDb Then
 			C_traiva = F_TraivaCorr
 		End If
@@ -66,7 +66,7 @@ Friend Class TraivaCorrispettivi
 		End If
 	End Sub
 	Private Sub DCTraiva_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DCTraiva.Enter
-        If IsDBNull(C_traiva) Then C_traiva = 2
+        If C_traiva = 0 Then C_traiva = 2
         DCTraiva.Text = CaricaValore("IvaTrattamento", "descrizione", "idautonumber", C_traiva)
         With DCTraiva
             ' Selecting the whole text lets the next keystroke replace it.
