@@ -124,7 +124,7 @@ Friend Class AFattureDistintaModifica
         Dim Rp_ As Microsoft.VisualBasic.MsgBoxResult = MsgBox(S_Sicuro(), vbQuestion + vbYesNo)
         If Rp_ = vbNo Then Return
 
-        On Error Resume Next
+        On Error GoTo ErroreAzzeramento
         sql = " select * FROM "
         sql = sql & vbCrLf & " ClientiFattureAnticipate  "
         sql = sql & vbCrLf & " where "
@@ -140,11 +140,12 @@ Friend Class AFattureDistintaModifica
             sql = sql & vbCrLf & "  SET  IDBanca = 0, Abi = NULL, Cab = NULL, idTransazione = 0, Presentata = 0"
             sql = sql & vbCrLf & " where "
             sql = sql & vbCrLf & " numerofattura = " & rrcd0.Fields("NumeroFattura").Value
-            EseguiSqlComm(sql)
+            cn.Execute(sql)
             rrcd0.MoveNext()
         Loop
         rrcd0.Close()
 
+        On Error Resume Next
         sql = "delete "
         sql = sql & vbCrLf & " FROM "
         sql = sql & vbCrLf & " ClientiFattureAnticipate  "
@@ -154,6 +155,14 @@ Friend Class AFattureDistintaModifica
 
         On Error Resume Next
         Ridimensiona()
+        Exit Sub
+
+ErroreAzzeramento:
+        MsgBox(Err.Description, vbExclamation)
+        Resume AnnullaEliminazione
+AnnullaEliminazione:
+        On Error Resume Next
+        rrcd0.Close()
     End Sub
 
     Private Sub Command2_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command2.Click
