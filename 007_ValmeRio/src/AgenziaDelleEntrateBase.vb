@@ -360,12 +360,18 @@ L0:
     ''' <summary>
     ''' Builds one table per F24 record type: A, M, the V variants A, B and C, and Z. After ID, each
     ''' column is one fixed-width field of the record, numbered from 1 in file order. Resume Next
-    ''' stays in force for the whole sub. A failing DROP or CREATE is therefore skipped without
-    ''' being logged, and the next statement still runs. No error reaches the caller.
+    ''' covers only the DROPs. A failing CREATE is logged through SalvaInTxtComando, and the next
+    ''' statement still runs. No error reaches the caller.
     ''' </summary>
     Public Sub CreaRkd_F24()
         On Error Resume Next
         cn.Execute("DROP Table F24_recordA ")
+        cn.Execute("DROP Table F24_recordM ")
+        cn.Execute("DROP Table F24_recordV_A ")
+        cn.Execute("DROP Table F24_recordV_B ")
+        cn.Execute("DROP Table F24_recordV_C ")
+        cn.Execute("DROP Table F24_recordZ ")
+        On Error GoTo L0
         sql = "Create Table F24_recordA ("
         sql = sql & vbNewLine & "  ID [int] IDENTITY(1,1) NOT NULL"
         ' The first column of every record table defaults to the record's type letter. An INSERT
@@ -933,7 +939,7 @@ L0:
         sql = sql & vbNewLine & " , V_B219 Char(15) NULL"
         sql = sql & vbNewLine & " , V_B220 Char(8) NULL"
         sql = sql & vbNewLine & " , V_B221 Char(82) NULL"
-        sql = sql & vbNewLine & " , V_BUltimi tre caratteri di controllo Char() NULL"
+        ' Ultimi tre caratteri di controllo
         sql = sql & vbNewLine & " , V_B222 Char(1) NOT NULL DEFAULT  'A'"
         sql = sql & vbNewLine & " , V_B223 Char(2) NULL"
         sql = sql & ") ON [PRIMARY]"
@@ -947,10 +953,10 @@ L0:
         sql = sql & vbNewLine & " , V_C5 Char(25) NULL"
         sql = sql & vbNewLine & " , V_C6 Char(20) NULL"
         sql = sql & vbNewLine & " , V_C7 Char(16) NULL"
-        sql = sql & vbNewLine & " , V_CIdentificazione modello Char() NULL"
+        ' Identificazione modello
         sql = sql & vbNewLine & " , V_C8 Char(1)  NOT NULL DEFAULT  '8'"
-        sql = sql & vbNewLine & " , V_CSezione Erario Char() NULL"
-        sql = sql & vbNewLine & " , V_CCAMPO Char(CONFIGURAZIONE) NULL"
+        ' Sezione Erario
+        ' CAMPO CONFIGURAZIONE
         sql = sql & vbNewLine & " , V_C9 Char(3) NULL"
         sql = sql & vbNewLine & " , V_C10 Char(11) NULL"
         ' From V_C11 to V_C150, the same five widths (1, 17, 4, 4, 15) repeat 28 times. Inserting
@@ -961,183 +967,183 @@ L0:
         sql = sql & vbNewLine & " , V_C13 Char(4) NULL"
         sql = sql & vbNewLine & " , V_C14 Char(4) NULL"
         sql = sql & vbNewLine & " , V_C15 Char(15) NULL"
-        sql = sql & vbNewLine & " , V_CRiga 2 Char() NULL"
+        ' Riga 2
         sql = sql & vbNewLine & " , V_C16 Char(1) NULL"
         sql = sql & vbNewLine & " , V_C17 Char(17) NULL"
         sql = sql & vbNewLine & " , V_C18 Char(4) NULL"
         sql = sql & vbNewLine & " , V_C19 Char(4) NULL"
         sql = sql & vbNewLine & " , V_C20 Char(15) NULL"
-        sql = sql & vbNewLine & " , V_CRiga 3 Char() NULL"
+        ' Riga 3
         sql = sql & vbNewLine & " , V_C21 Char(1) NULL"
         sql = sql & vbNewLine & " , V_C22 Char(17) NULL"
         sql = sql & vbNewLine & " , V_C23 Char(4) NULL"
         sql = sql & vbNewLine & " , V_C24 Char(4) NULL"
         sql = sql & vbNewLine & " , V_C25 Char(15) NULL"
-        sql = sql & vbNewLine & " , V_CRiga 4 Char() NULL"
+        ' Riga 4
         sql = sql & vbNewLine & " , V_C26 Char(1) NULL"
         sql = sql & vbNewLine & " , V_C27 Char(17) NULL"
         sql = sql & vbNewLine & " , V_C28 Char(4) NULL"
         sql = sql & vbNewLine & " , V_C29 Char(4) NULL"
         sql = sql & vbNewLine & " , V_C30 Char(15) NULL"
-        sql = sql & vbNewLine & " , V_CRiga 5 Char() NULL"
+        ' Riga 5
         sql = sql & vbNewLine & " , V_C31 Char(1) NULL"
         sql = sql & vbNewLine & " , V_C32 Char(17) NULL"
         sql = sql & vbNewLine & " , V_C33 Char(4) NULL"
         sql = sql & vbNewLine & " , V_C34 Char(4) NULL"
         sql = sql & vbNewLine & " , V_C35 Char(15) NULL"
-        sql = sql & vbNewLine & " , V_CRiga 6 Char() NULL"
+        ' Riga 6
         sql = sql & vbNewLine & " , V_C36 Char(1) NULL"
         sql = sql & vbNewLine & " , V_C37 Char(17) NULL"
         sql = sql & vbNewLine & " , V_C38 Char(4) NULL"
         sql = sql & vbNewLine & " , V_C39 Char(4) NULL"
         sql = sql & vbNewLine & " , V_C40 Char(15) NULL"
-        sql = sql & vbNewLine & " , V_CRiga 7 Char() NULL"
+        ' Riga 7
         sql = sql & vbNewLine & " , V_C41 Char(1) NULL"
         sql = sql & vbNewLine & " , V_C42 Char(17) NULL"
         sql = sql & vbNewLine & " , V_C43 Char(4) NULL"
         sql = sql & vbNewLine & " , V_C44 Char(4) NULL"
         sql = sql & vbNewLine & " , V_C45 Char(15) NULL"
-        sql = sql & vbNewLine & " , V_CRiga 8 Char() NULL"
+        ' Riga 8
         sql = sql & vbNewLine & " , V_C46 Char(1) NULL"
         sql = sql & vbNewLine & " , V_C47 Char(17) NULL"
         sql = sql & vbNewLine & " , V_C48 Char(4) NULL"
         sql = sql & vbNewLine & " , V_C49 Char(4) NULL"
         sql = sql & vbNewLine & " , V_C50 Char(15) NULL"
-        sql = sql & vbNewLine & " , V_CRiga 9 Char() NULL"
+        ' Riga 9
         sql = sql & vbNewLine & " , V_C51 Char(1) NULL"
         sql = sql & vbNewLine & " , V_C52 Char(17) NULL"
         sql = sql & vbNewLine & " , V_C53 Char(4) NULL"
         sql = sql & vbNewLine & " , V_C54 Char(4) NULL"
         sql = sql & vbNewLine & " , V_C55 Char(15) NULL"
-        sql = sql & vbNewLine & " , V_CRiga 10 Char() NULL"
+        ' Riga 10
         sql = sql & vbNewLine & " , V_C56 Char(1) NULL"
         sql = sql & vbNewLine & " , V_C57 Char(17) NULL"
         sql = sql & vbNewLine & " , V_C58 Char(4) NULL"
         sql = sql & vbNewLine & " , V_C59 Char(4) NULL"
         sql = sql & vbNewLine & " , V_C60 Char(15) NULL"
-        sql = sql & vbNewLine & " , V_CRiga 11 Char() NULL"
+        ' Riga 11
         sql = sql & vbNewLine & " , V_C61 Char(1) NULL"
         sql = sql & vbNewLine & " , V_C62 Char(17) NULL"
         sql = sql & vbNewLine & " , V_C63 Char(4) NULL"
         sql = sql & vbNewLine & " , V_C64 Char(4) NULL"
         sql = sql & vbNewLine & " , V_C65 Char(15) NULL"
-        sql = sql & vbNewLine & " , V_CRiga 12 Char() NULL"
+        ' Riga 12
         sql = sql & vbNewLine & " , V_C66 Char(1) NULL"
         sql = sql & vbNewLine & " , V_C67 Char(17) NULL"
         sql = sql & vbNewLine & " , V_C68 Char(4) NULL"
         sql = sql & vbNewLine & " , V_C69 Char(4) NULL"
         sql = sql & vbNewLine & " , V_C70 Char(15) NULL"
-        sql = sql & vbNewLine & " , V_CRiga 13 Char() NULL"
+        ' Riga 13
         sql = sql & vbNewLine & " , V_C71 Char(1) NULL"
         sql = sql & vbNewLine & " , V_C72 Char(17) NULL"
         sql = sql & vbNewLine & " , V_C73 Char(4) NULL"
         sql = sql & vbNewLine & " , V_C74 Char(4) NULL"
         sql = sql & vbNewLine & " , V_C75 Char(15) NULL"
-        sql = sql & vbNewLine & " , V_CRiga 14 Char() NULL"
+        ' Riga 14
         sql = sql & vbNewLine & " , V_C76 Char(1) NULL"
         sql = sql & vbNewLine & " , V_C77 Char(17) NULL"
         sql = sql & vbNewLine & " , V_C78 Char(4) NULL"
         sql = sql & vbNewLine & " , V_C79 Char(4) NULL"
         sql = sql & vbNewLine & " , V_C80 Char(15) NULL"
-        sql = sql & vbNewLine & " , V_CRiga 15 Char() NULL"
+        ' Riga 15
         sql = sql & vbNewLine & " , V_C81 Char(1) NULL"
         sql = sql & vbNewLine & " , V_C82 Char(17) NULL"
         sql = sql & vbNewLine & " , V_C83 Char(4) NULL"
         sql = sql & vbNewLine & " , V_C84 Char(4) NULL"
         sql = sql & vbNewLine & " , V_C85 Char(15) NULL"
-        sql = sql & vbNewLine & " , V_CRiga 16 Char() NULL"
+        ' Riga 16
         sql = sql & vbNewLine & " , V_C86 Char(1) NULL"
         sql = sql & vbNewLine & " , V_C87 Char(17) NULL"
         sql = sql & vbNewLine & " , V_C88 Char(4) NULL"
         sql = sql & vbNewLine & " , V_C89 Char(4) NULL"
         sql = sql & vbNewLine & " , V_C90 Char(15) NULL"
-        sql = sql & vbNewLine & " , V_CRiga 17 Char() NULL"
+        ' Riga 17
         sql = sql & vbNewLine & " , V_C91 Char(1) NULL"
         sql = sql & vbNewLine & " , V_C92 Char(17) NULL"
         sql = sql & vbNewLine & " , V_C93 Char(4) NULL"
         sql = sql & vbNewLine & " , V_C94 Char(4) NULL"
         sql = sql & vbNewLine & " , V_C95 Char(15) NULL"
-        sql = sql & vbNewLine & " , V_CRiga 18 Char() NULL"
+        ' Riga 18
         sql = sql & vbNewLine & " , V_C96 Char(1) NULL"
         sql = sql & vbNewLine & " , V_C97 Char(17) NULL"
         sql = sql & vbNewLine & " , V_C98 Char(4) NULL"
         sql = sql & vbNewLine & " , V_C99 Char(4) NULL"
         sql = sql & vbNewLine & " , V_C100 Char(15) NULL"
-        sql = sql & vbNewLine & " , V_CRiga 19 Char() NULL"
+        ' Riga 19
         sql = sql & vbNewLine & " , V_C101 Char(1) NULL"
         sql = sql & vbNewLine & " , V_C102 Char(17) NULL"
         sql = sql & vbNewLine & " , V_C103 Char(4) NULL"
         sql = sql & vbNewLine & " , V_C104 Char(4) NULL"
         sql = sql & vbNewLine & " , V_C105 Char(15) NULL"
-        sql = sql & vbNewLine & " , V_CRiga 20 Char() NULL"
+        ' Riga 20
         sql = sql & vbNewLine & " , V_C106 Char(1) NULL"
         sql = sql & vbNewLine & " , V_C107 Char(17) NULL"
         sql = sql & vbNewLine & " , V_C108 Char(4) NULL"
         sql = sql & vbNewLine & " , V_C109 Char(4) NULL"
         sql = sql & vbNewLine & " , V_C110 Char(15) NULL"
-        sql = sql & vbNewLine & " , V_CRiga 21 Char() NULL"
+        ' Riga 21
         sql = sql & vbNewLine & " , V_C111 Char(1) NULL"
         sql = sql & vbNewLine & " , V_C112 Char(17) NULL"
         sql = sql & vbNewLine & " , V_C113 Char(4) NULL"
         sql = sql & vbNewLine & " , V_C114 Char(4) NULL"
         sql = sql & vbNewLine & " , V_C115 Char(15) NULL"
-        sql = sql & vbNewLine & " , V_CRiga 22 Char() NULL"
+        ' Riga 22
         sql = sql & vbNewLine & " , V_C116 Char(1) NULL"
         sql = sql & vbNewLine & " , V_C117 Char(17) NULL"
         sql = sql & vbNewLine & " , V_C118 Char(4) NULL"
         sql = sql & vbNewLine & " , V_C119 Char(4) NULL"
         sql = sql & vbNewLine & " , V_C120 Char(15) NULL"
-        sql = sql & vbNewLine & " , V_CRiga 23 Char() NULL"
+        ' Riga 23
         sql = sql & vbNewLine & " , V_C121 Char(1) NULL"
         sql = sql & vbNewLine & " , V_C122 Char(17) NULL"
         sql = sql & vbNewLine & " , V_C123 Char(4) NULL"
         sql = sql & vbNewLine & " , V_C124 Char(4) NULL"
         sql = sql & vbNewLine & " , V_C125 Char(15) NULL"
-        sql = sql & vbNewLine & " , V_CRiga 24 Char() NULL"
+        ' Riga 24
         sql = sql & vbNewLine & " , V_C126 Char(1) NULL"
         sql = sql & vbNewLine & " , V_C127 Char(17) NULL"
         sql = sql & vbNewLine & " , V_C128 Char(4) NULL"
         sql = sql & vbNewLine & " , V_C129 Char(4) NULL"
         sql = sql & vbNewLine & " , V_C130 Char(15) NULL"
-        sql = sql & vbNewLine & " , V_CRiga 25 Char() NULL"
+        ' Riga 25
         sql = sql & vbNewLine & " , V_C131 Char(1) NULL"
         sql = sql & vbNewLine & " , V_C132 Char(17) NULL"
         sql = sql & vbNewLine & " , V_C133 Char(4) NULL"
         sql = sql & vbNewLine & " , V_C134 Char(4) NULL"
         sql = sql & vbNewLine & " , V_C135 Char(15) NULL"
-        sql = sql & vbNewLine & " , V_CRiga 26 Char() NULL"
+        ' Riga 26
         sql = sql & vbNewLine & " , V_C136 Char(1) NULL"
         sql = sql & vbNewLine & " , V_C137 Char(17) NULL"
         sql = sql & vbNewLine & " , V_C138 Char(4) NULL"
         sql = sql & vbNewLine & " , V_C139 Char(4) NULL"
         sql = sql & vbNewLine & " , V_C140 Char(15) NULL"
-        sql = sql & vbNewLine & " , V_CRiga 27 Char() NULL"
+        ' Riga 27
         sql = sql & vbNewLine & " , V_C141 Char(1) NULL"
         sql = sql & vbNewLine & " , V_C142 Char(17) NULL"
         sql = sql & vbNewLine & " , V_C143 Char(4) NULL"
         sql = sql & vbNewLine & " , V_C144 Char(4) NULL"
         sql = sql & vbNewLine & " , V_C145 Char(15) NULL"
-        sql = sql & vbNewLine & " , V_CRiga 28 Char() NULL"
+        ' Riga 28
         sql = sql & vbNewLine & " , V_C146 Char(1) NULL"
         sql = sql & vbNewLine & " , V_C147 Char(17) NULL"
         sql = sql & vbNewLine & " , V_C148 Char(4) NULL"
         sql = sql & vbNewLine & " , V_C149 Char(4) NULL"
         sql = sql & vbNewLine & " , V_C150 Char(15) NULL"
-        sql = sql & vbNewLine & " , V_CTotali di Sezione Char() NULL"
+        ' Totali di Sezione
         sql = sql & vbNewLine & " , V_C151 Char(15) NULL"
         sql = sql & vbNewLine & " , V_C152 Char(15) NULL"
         sql = sql & vbNewLine & " , V_C153 Char(1) NOT NULL DEFAULT  'P'"
         sql = sql & vbNewLine & " , V_C154 Char(15) NULL"
-        sql = sql & vbNewLine & " , V_CSpazio non utilizzato Char() NULL"
+        ' Spazio non utilizzato
         ' V_C155 is the widest field of record V_C, at 494 characters.
         sql = sql & vbNewLine & " , V_C155 Char(494) NULL"
-        sql = sql & vbNewLine & " , V_CSaldo Finale Char() NULL"
+        ' Saldo Finale
         sql = sql & vbNewLine & " , V_C156 Char(15) NULL"
-        sql = sql & vbNewLine & " , V_CEstremi del versamento Char() NULL"
+        ' Estremi del versamento
         sql = sql & vbNewLine & " , V_C157 Char(8) NULL"
-        sql = sql & vbNewLine & " , V_CSpazio non utilizzato Char() NULL"
+        ' Spazio non utilizzato
         sql = sql & vbNewLine & " , V_C158 Char(82) NULL"
-        sql = sql & vbNewLine & " , V_CUltimi tre caratteri di controllo Char() NULL"
+        ' Ultimi tre caratteri di controllo
         sql = sql & vbNewLine & " , V_C159 Char(1) NOT NULL DEFAULT  'A'"
         sql = sql & vbNewLine & " , V_C160 Char(2) NULL"
         sql = sql & ") ON [PRIMARY]"
@@ -1161,7 +1167,10 @@ L0:
         sql = sql & vbNewLine & " , Z7 Char(2) NULL"
         sql = sql & ") ON [PRIMARY]"
         cn.Execute (sql)
-
+        Exit Sub
+L0:
+        SalvaInTxtComando(sql)
+        Resume Next
     End Sub
 
 End Module
