@@ -140,7 +140,7 @@ Errore:
         sql = sql & vbCrLf & ", ('PV','PAVIA')"
         sql = sql & vbCrLf & ", ('PZ','POTENZA')"
         sql = sql & vbCrLf & ", ('RA','RAVENNA')"
-        sql = sql & vbCrLf & ", ('RC ','REGGIO CALABRIA')"
+        sql = sql & vbCrLf & ", ('RC','REGGIO CALABRIA')"
         sql = sql & vbCrLf & ", ('RE','REGGIO EMILIA')"
         sql = sql & vbCrLf & ", ('RG','RAGUSA')"
         sql = sql & vbCrLf & ", ('RI','RIETI')"
