@@ -801,7 +801,7 @@ Module AggiornaImpegnato1
         sql = sql & vbCrLf & " ImportoTotaleValuta=0 where ImportoTotaleValuta is null "
         EseguiSqlComm(sql)
         sql = "update FornitoriImpegniProgetti set"
-        sql = sql & vbCrLf & " ImportoValuta=0 where ImportoValuta is null "
+        sql = sql & vbCrLf & " ImponibileValuta=0 where ImponibileValuta is null "
         EseguiSqlComm(sql)
 
         '*******************************CLIENTI*******************************************************
@@ -841,7 +841,7 @@ Module AggiornaImpegnato1
         sql = sql & vbCrLf & " Idpagamento=1 where Idpagamento is null "
         EseguiSqlComm(sql)
 
-        sql = "alter TABLE FornitoriImpegniProgettiTesta add"
+        sql = "alter TABLE ClientiImpegniProgettiTesta add"
         sql = sql & vbCrLf & " [NumeroContratto] nvarchar (30) NULL"
         EseguiSqlComm(sql)
         sql = "CREATE TABLE [ClientiImpegniProgetti] ("
