@@ -231,6 +231,10 @@ Partial Class Anagrafica
             Else
                 ControllaPIva(Codice_fiscale.Text, Ok)
             End If
+            If Ok = False Then
+                Codice_fiscale.Focus()
+                GoTo Exit_
+            End If
         End If
 
         sql = "select * from contatti "
@@ -461,11 +465,15 @@ Exit_:
         PosDgv1 = 0
         PosDgv1 = DataGrid1.CurrentRow.Index
         If IsNt(DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells(0).Value) = False Then
-            ' From here on, errors from the delete and the reload are ignored and the remaining
-            ' steps still run.
+            ' From here on, an error from the delete is shown and stops the handler, while errors
+            ' from the reload are ignored and the remaining steps still run.
             On Error Resume Next
             sql = "delete from contattidaelenco where idfunzione=" & DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells(0).Value
-            EseguiSqlComm(sql)
+            cn.Execute(sql)
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description, vbExclamation)
+                Exit Sub
+            End If
             Ridimensiona()
             C_idfunzione = 0
             Azzera_contatto()
