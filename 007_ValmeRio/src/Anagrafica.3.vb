@@ -10,10 +10,11 @@ Partial Friend Class Anagrafica
         If IsNt(Nomesocietà) Then Errore = True
         If C_tipo_contatto = 0 Then Errore = True
 
-        ' Only a non-empty name together with a missing branch or contact type stops the save here
-        ' and puts focus back on the name.
+        ' A missing name, branch or contact type stops the save here and puts focus back on the
+        ' name.
         If Errore And IsNt(Nomesocietà) Then
-
+            Nomesocietà.Focus()
+            Exit Sub
         Else
             If Not IsNt(Nomesocietà) Then
                 If Errore = True Then
@@ -27,6 +28,7 @@ Partial Friend Class Anagrafica
         If IsNt(Id_Fornitore) Then
             'è un nuovo contatto
             rrcd1.Open("Select * from contatti", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+            On Error GoTo ErroreSalvataggio
             rrcd1.AddNew()
             ' The new id is written before Update and read back into Id_Fornitore, so Id_Fornitore
             ' still identifies the record once the recordset is closed.
@@ -109,9 +111,8 @@ Partial Friend Class Anagrafica
             If Not IsNt(Note_contatto.Text) Then rrcd1.Fields.Item("Note").Value = Note_contatto.Text
             If Not IsNt(C_Sede) Then rrcd1.Fields.Item("idsede").Value = C_Sede
 
-            ' From here to the end of the method, a runtime error is skipped and execution moves
-            ' to the next statement. That includes the Update, the close and the name cleanup
-            ' below.
+            ' From here to the Update, a runtime error is skipped and execution moves to the next
+            ' statement. An error in the Update goes to ErroreSalvataggio.
             On Error Resume Next
 
             If Not IsNt(C_IdGruppo) Then rrcd1.Fields.Item("IdGruppo").Value = C_IdGruppo Else rrcd1.Fields.Item("IdGruppo").Value = 0
@@ -128,19 +129,31 @@ Partial Friend Class Anagrafica
             If Not IsNt(Badge.Text) Then rrcd1.Fields.Item("badge").Value = Badge.Text Else rrcd1.Fields.Item("badge").Value = ""
             If Not IsNt(C_Corrente.Text) Then rrcd1.Fields.Item("ccorrente").Value = C_Corrente.Text Else rrcd1.Fields.Item("ccorrente").Value = ""
 
+            On Error GoTo ErroreSalvataggio
             rrcd1.Update()
             Close_rrcd()
         End If
 
         On Error Resume Next
 
-        ' This statement has no WHERE clause, so it runs on every row of contatti, and each row's
-        ' Badge text is removed from its own company name. Any error here is ignored because of
-        ' the On Error Resume Next above.
-        sql = "UPDATE contatti set nomesocietà = Replace(Nomesocietà,Badge,'')"
-        cn.Execute(sql)
+        ' This statement runs only on the saved contact, and its Badge text is removed from its
+        ' company name. Any error here is ignored because of the On Error Resume Next above.
+        Dim cmdNome As New ADODB.Command
+        cmdNome.ActiveConnection = cn
+        cmdNome.CommandText = "UPDATE contatti set nomesocietà = Replace(Nomesocietà,Badge,'') WHERE idcontatto = ?"
+        cmdNome.Parameters.Append(cmdNome.CreateParameter("idcontatto", ADODB.DataTypeEnum.adDouble, ADODB.ParameterDirectionEnum.adParamInput, , Id_Fornitore))
+        cmdNome.Execute()
 
         Me.Close()
+        Exit Sub
+
+ErroreSalvataggio:
+        Dim Messaggio As String = Err.Description
+        ' A new contact that was not stored gets its id back to empty, so the next save inserts it.
+        If rrcd1.EditMode = ADODB.EditModeEnum.adEditAdd Then Id_Fornitore = 0
+        If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+        Close_rrcd()
+        MsgBox(Messaggio, MsgBoxStyle.Critical)
 
     End Sub
 
@@ -159,9 +172,18 @@ Partial Friend Class Anagrafica
      " GROUP BY partitadoppia.IDContatto", cn, ADODB.CursorTypeEnum.adOpenKeyset,
         ADODB.LockTypeEnum.adLockPessimistic)
 
-        If rrbl.EOF Then
-            ' List rows are deleted first, then the contact itself. Both deletes skip a contact
-            ' that appears in donatori, yet Cancella is set and the form closes either way.
+        Dim cmdDonatori As New ADODB.Command
+        cmdDonatori.ActiveConnection = cn
+        cmdDonatori.CommandText = "SELECT idcontatto FROM donatori WHERE idcontatto = ?"
+        cmdDonatori.Parameters.Append(cmdDonatori.CreateParameter("idcontatto", ADODB.DataTypeEnum.adDouble, ADODB.ParameterDirectionEnum.adParamInput, , Id_Fornitore))
+        Dim rrdn As New ADODB.Recordset
+        rrdn.Open(cmdDonatori)
+        Dim InDonatori As Boolean = Not rrdn.EOF
+        rrdn.Close()
+
+        If rrbl.EOF And Not InDonatori Then
+            ' List rows are deleted first, then the contact itself. A contact that appears in
+            ' donatori is not deleted and the locked message is shown instead.
             sql = "delete from contattidaelenco where idcontatto=" & Id_Fornitore
             sql = sql & vbCrLf & " and not exists (select idcontatto from donatori where donatori.idcontatto = contattidaelenco.idcontatto)"
             EseguiSqlComm(sql)
