@@ -226,7 +226,16 @@ Partial Friend Class Anagrafica
             rrcd1.Fields("Mnemo").Value = rrcd1.Fields("nomesocietà").Value
             rrcd1.Fields("I_Proj").Value = 0
 
+            Err.Clear()
             rrcd1.Update()
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description)
+                rrcd1.CancelUpdate()
+                rrcd1.Close()
+                Close_rrcd()
+                ApriDbSede.Errore = True
+                Exit Sub
+            End If
 
             ' The new id is read back after Update and copied into Id_ConInfo.
             Id_Fornitore = rrcd1.Fields("Idcontatto").Value
