@@ -319,15 +319,15 @@ errorehandler:
         sql = "Select * from contattidaelenco where idfunzione=" & C_idfunzione
         rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         C_idfunzione = rrcd1("IdFunzione").Value
-        C_telefono_ufficio.Text = rrcd1("telefonoufficio").Value
-        C_telefono_cellulare.Text = rrcd1("TelefonoCellulare").Value
-        C_numero_fax.Text = rrcd1("numerofax").Value
-        C_indirizzopostaelettronica.Text = rrcd1("indirizzopostaelettronica").Value
-        Nome.Text = rrcd1("nome").Value
-        Cognome.Text = rrcd1("cognome").Value
+        C_telefono_ufficio.Text = rrcd1("telefonoufficio").Value.ToString()
+        C_telefono_cellulare.Text = rrcd1("TelefonoCellulare").Value.ToString()
+        C_numero_fax.Text = rrcd1("numerofax").Value.ToString()
+        C_indirizzopostaelettronica.Text = rrcd1("indirizzopostaelettronica").Value.ToString()
+        Nome.Text = rrcd1("nome").Value.ToString()
+        Cognome.Text = rrcd1("cognome").Value.ToString()
         C_funzione = rrcd1("Funzione").Value
         DataCombo5.Text = rrcd1("Funzione").Value
-        C_note_contatto.Text = rrcd1("Note").Value
+        C_note_contatto.Text = rrcd1("Note").Value.ToString()
         rrcd1.Close()
         ' The combo's final text comes from this lookup on C_funzione, not from the raw Funzione
         ' value set above.
