@@ -136,63 +136,63 @@ Friend Class AnagraficaRipristina
         '-----------
         If Not IsNt(C_Tipoanagrafica) Then
             If InStr(1, sql, "where") <> 0 Then
-                sql = sql & vbCrLf & " And ("
+                sql = sql & vbCrLf & " And (("
             Else
-                sql = sql & vbCrLf & " where ("
+                sql = sql & vbCrLf & " where (("
             End If
             sql = sql & vbCrLf & " C.IdTipoAnagrafica=" & C_Tipoanagrafica & ")"
-            sql = sql & vbCrLf & " OR( C.Sel = 1 )"
+            sql = sql & vbCrLf & " OR( C.Sel = 1 ))"
         End If
         ' Check2, the box beside Label23, keeps rows that have no DataScaContr or whose Chiuso is
         ' not 1.
         If Check2.CheckState = 1 Then
             If InStr(1, sql, "where") <> 0 Then
-                sql = sql & vbCrLf & " And ("
+                sql = sql & vbCrLf & " And (("
             Else
-                sql = sql & vbCrLf & " where ("
+                sql = sql & vbCrLf & " where (("
             End If
             sql = sql & vbCrLf & "  DataScaContr Is Null Or Not Chiuso =1)"
-            sql = sql & vbCrLf & " OR( C.Sel = 1 )"
+            sql = sql & vbCrLf & " OR( C.Sel = 1 ))"
         End If
         If Not IsNt(C_Sede) Then
             If InStr(1, sql, "where") <> 0 Then
-                sql = sql & vbCrLf & " And ("
+                sql = sql & vbCrLf & " And (("
             Else
-                sql = sql & vbCrLf & " where ("
+                sql = sql & vbCrLf & " where (("
             End If
             On Error Resume Next
             sql = sql & vbCrLf & "  C.idsede = " & C_Sede
             sql = sql & vbCrLf & ")"
-            sql = sql & vbCrLf & " OR( C.Sel = 1 )"
+            sql = sql & vbCrLf & " OR( C.Sel = 1 ))"
         End If
 
 
         If Not IsNt(Nome.Text) Then
             If InStr(1, sql, "where") <> 0 Then
-                sql = sql & vbCrLf & " And ("
+                sql = sql & vbCrLf & " And (("
             Else
-                sql = sql & vbCrLf & " where ("
+                sql = sql & vbCrLf & " where (("
             End If
             On Error Resume Next
-            ' Nome.Text is overwritten with Apostrofo's result, so each reload passes the box's
-            ' already processed text through Apostrofo again.
-            Nome.Text = Apostrofo(Nome.Text)
-            sql = sql & vbCrLf & "  C.NomeSocietà Like '%" & Controlla_Likestringa(Nome.Text) & "%'"
-            sql = sql & vbCrLf & "  or C.badge like '%" & Controlla_Likestringa(Nome.Text) & "%'"
-            sql = sql & vbCrLf & "  or C.IndirizzoPostaElettronica like '%" & Controlla_Likestringa(Nome.Text) & "%'"
+            ' Apostrofo's result is kept in NomeCerca, so Nome.Text keeps the text as typed and
+            ' each reload processes it once.
+            Dim NomeCerca As String = Apostrofo(Nome.Text)
+            sql = sql & vbCrLf & "  C.NomeSocietà Like '%" & Controlla_Likestringa(NomeCerca) & "%'"
+            sql = sql & vbCrLf & "  or C.badge like '%" & Controlla_Likestringa(NomeCerca) & "%'"
+            sql = sql & vbCrLf & "  or C.IndirizzoPostaElettronica like '%" & Controlla_Likestringa(NomeCerca) & "%'"
             sql = sql & vbCrLf & ")"
-            sql = sql & vbCrLf & " OR( C.Sel = 1 )"
+            sql = sql & vbCrLf & " OR( C.Sel = 1 ))"
         End If
 
         If Not IsNt(PIva.Text) Then
             If InStr(1, sql, "where") <> 0 Then
-                sql = sql & vbCrLf & " and ("
+                sql = sql & vbCrLf & " and (("
             Else
-                sql = sql & vbCrLf & " where ("
+                sql = sql & vbCrLf & " where (("
             End If
             ' One box searches both PartitaIva and Codicefiscale, with a contains match on each.
             sql = sql & vbCrLf & "  (C.PartitaIva like '%" & Controlla_Likestringa(Apostrofo(PIva.Text)) & "%' or C.Codicefiscale like '%" & Controlla_Likestringa(Apostrofo(PIva.Text)) & "%')"
-            sql = sql & vbCrLf & " OR( C.Sel = 1 )"
+            sql = sql & vbCrLf & " OR( C.Sel = 1 ))"
         End If
 
         If Not IsNt(C_Stato) Then
@@ -207,16 +207,16 @@ Friend Class AnagraficaRipristina
 
         If CheckDoubled.CheckState = 1 Then
             If InStr(1, sql, "where") <> 0 Then
-                sql = sql & vbCrLf & " and "
+                sql = sql & vbCrLf & " and ("
             Else
-                sql = sql & vbCrLf & " where "
+                sql = sql & vbCrLf & " where ("
             End If
 
             ' A name counts as duplicated when more than one backup row carries it. Two rows with
             ' the same NomeSocietà both show; a name held by a single row does not.
             sql = sql & vbCrLf & " (SELECT Count(nomesocietà) from ContattiSalva C1 where nomesocietà=C.nomesocietà) > 1"
 
-            sql = sql & vbCrLf & " OR ( C.Sel = 1 )"
+            sql = sql & vbCrLf & " OR ( C.Sel = 1 ))"
         End If
         ' Ticked rows come first, then rows are sorted by name.
         sql = sql & vbCrLf & " order by C.Sel Desc, nomesocietà"
@@ -385,6 +385,7 @@ errore:
 	Private Sub DataGrid1_CellMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles DataGrid1.CellMouseClick
         On Error Resume Next
         If IsNt(DataGrid1.Rows.Count) Then Exit Sub
+        If e.RowIndex < 0 Then Exit Sub
         ' Rows without an idContatto are ignored, since the updates below address the record by
         ' that id.
         If IsNt(DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("idContatto").Value) Then Exit Sub
@@ -552,6 +553,7 @@ errore:
         Dim C1 As String
         Dim Cosa_Scrivo As String
         Dim StringaDaSalvare As String
+        Dim ErroreSalvataggio As Boolean
         If DataGrid1 Is Nothing Then Exit Sub
         If IsNt(DataGrid1.Rows.Count) Then Exit Sub
         If IsNt(DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("idContatto").Value) Then Exit Sub
@@ -567,14 +569,7 @@ errore:
         ColonnaOggetto = e.ColumnIndex
         Cosa_Scrivo = ""
         If Not IsDBNull(DataGrid1.Rows(PosDgv1).Cells(C1).Value) Then Cosa_Scrivo = DataGrid1.Rows(PosDgv1).Cells(C1).Value
-        ' Numeric text is round-tripped through Double before saving, so leading zeros are
-        ' dropped: "00185" is written as "185".
-        If IsNumeric(Cosa_Scrivo) Then
-            Dim VvC As Double
-            VvC = Cosa_Scrivo
-            Cosa_Scrivo = VvC
-        End If
-        C_Fornitore = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells(0).Value
+        C_Fornitore = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("IdContatto").Value
         If C1 = "Il" Then
             ' An Il cell cleared to DBNull is given back its value from before editing, and
             ' nothing is written.
@@ -645,9 +640,11 @@ errore:
             If C1 = "ID_Card" Then StringaDaSalvare = Trim(VB.Left(Cosa_Scrivo, 20))
             If C1 = "ID_NSSF" Then StringaDaSalvare = Trim(VB.Left(Cosa_Scrivo, 20))
             If C1 = "ID_WHI" Then StringaDaSalvare = Trim(VB.Left(Cosa_Scrivo, 20))
+            If C1 = "ABI" Then StringaDaSalvare = Trim(VB.Left(Cosa_Scrivo, 8))
+            If C1 = "CAB" Then StringaDaSalvare = Trim(VB.Left(Cosa_Scrivo, 6))
 
-            ' Since eh resumes at the next line, a failed Open or Update is not reported, and the
-            ' fields below are still reset.
+            ' eh reports the first failure and resumes at the next line, so the cell gets back its
+            ' value from before editing and the fields below are still reset.
             On Error GoTo eh
             With rrcd1
                 ' The column is chosen by the grid column's name, so every editable grid column
@@ -660,6 +657,7 @@ errore:
                 .Update()
                 .Close()
             End With
+            If ErroreSalvataggio Then DataGrid1.Rows(PosDgv1).Cells(C1).Value = SalvaValore
 
             C_Fornitore = 0
             Cosa_Scrivo = ""
@@ -672,6 +670,8 @@ errore:
             SalvaValore = ""
             Exit Sub
 eh:
+            If Not ErroreSalvataggio Then MsgBox(Err.Description)
+            ErroreSalvataggio = True
             Resume Next
         End If
 
@@ -690,6 +690,7 @@ eh:
     Private Sub Command2_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command2.Click
         C_Fornitore = 0
         RecuperaAnagrafica()
+        Call Ridimensiona()
     End Sub
 
     ''' <summary>
@@ -832,10 +833,10 @@ eh:
                     sql = sql & vbCrLf & " where ("
                 End If
                 On Error Resume Next
-                Nome.Text = Apostrofo(Nome.Text)
-                sql = sql & vbCrLf & "  NomeSocietà like '%" & Controlla_Likestringa(Nome.Text) & "%'"
-                sql = sql & vbCrLf & "  or badge like '%" & Controlla_Likestringa(Nome.Text) & "%'"
-                sql = sql & vbCrLf & "  or IndirizzoPostaElettronica like '%" & Controlla_Likestringa(Nome.Text) & "%'"
+                Dim NomeCerca As String = Apostrofo(Nome.Text)
+                sql = sql & vbCrLf & "  NomeSocietà like '%" & Controlla_Likestringa(NomeCerca) & "%'"
+                sql = sql & vbCrLf & "  or badge like '%" & Controlla_Likestringa(NomeCerca) & "%'"
+                sql = sql & vbCrLf & "  or IndirizzoPostaElettronica like '%" & Controlla_Likestringa(NomeCerca) & "%'"
                 sql = sql & vbCrLf & ")"
             End If
 
@@ -1030,10 +1031,11 @@ eh:
 
         rrcd1.Close()
         Exit Sub
-' The failing statement text goes to SalvaInTxtComando, and Resume Next continues with the
-' following line. So a failed insert still runs the delete and the renumbering.
+' The failing statement text goes to SalvaInTxtComando, the error is shown, and Resume Next
+' continues with the following line. So a failed insert still runs the delete and the renumbering.
 error_Renamed:
         SalvaInTxtComando((sql))
+        MsgBox(Err.Description)
         Resume Next
     End Sub
 	''' <summary>
