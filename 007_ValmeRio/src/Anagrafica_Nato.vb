@@ -9,6 +9,7 @@ Friend Class Anagrafica_Nato
 	''' </summary>
 	Dim C_Id As Double
 	Dim valida As Boolean
+	Dim caricato As Boolean
 
 	<System.Diagnostics.DebuggerNonUserCode()> Public Sub New()
 		MyBase.New()
@@ -18,7 +19,15 @@ Friend Class Anagrafica_Nato
 
     Private Sub Command1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command1.Click
         Me.Cursor = Cursors.AppStarting
-        Call Salvataggio()
+        Try
+            Call Salvataggio()
+        Catch ex As Exception
+            If rrcd1.State <> 0 AndAlso rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            Call Close_rrcd()
+            Me.Cursor = Cursors.Default
+            MsgBox(ex.Message)
+            Exit Sub
+        End Try
         Me.Cursor = Cursors.Default
         Me.Close()
     End Sub
@@ -28,19 +37,22 @@ Friend Class Anagrafica_Nato
     End Sub
 
     Private Sub Data_report_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Data_report.Enter
-        ' The stored values are read again every time the date box gains focus, replacing what the
+        ' The stored values are read the first time the date box gains focus, replacing what the
         ' controls showed. With no Id_Fornitore the text is also not selected.
         If Not IsNothing.IsNt(Id_Fornitore) Then
-            rrcd1.Open("Select Natoa,Provincianascita,il,sesso from contatti where idcontatto = " & Id_Fornitore, cn, 3, 2)
-            rrcd1.MoveFirst()
-            ' Only the field reads and Close are covered; a failed Open or MoveFirst still raises.
-            ' A field that fails to load, such as a null value, leaves its control unchanged.
-            On Error Resume Next
-            Data_report.Text = rrcd1("Il").Value
-            DataCombo1.Text = rrcd1("NatoA").Value
-            statooprovincia.Text = rrcd1("ProvinciaNascita").Value
-            Sesso.Text = rrcd1("Sesso").Value
-            rrcd1.Close()
+            If Not caricato Then
+                rrcd1.Open("Select Natoa,Provincianascita,il,sesso from contatti where idcontatto = " & Id_Fornitore, cn, 3, 2)
+                rrcd1.MoveFirst()
+                ' Only the field reads and Close are covered; a failed Open or MoveFirst still raises.
+                ' A field that fails to load, such as a null value, leaves its control unchanged.
+                On Error Resume Next
+                Data_report.Text = rrcd1("Il").Value
+                DataCombo1.Text = rrcd1("NatoA").Value
+                statooprovincia.Text = rrcd1("ProvinciaNascita").Value
+                Sesso.Text = rrcd1("Sesso").Value
+                rrcd1.Close()
+                caricato = True
+            End If
         Else
             Exit Sub
         End If
@@ -137,8 +149,8 @@ Friend Class Anagrafica_Nato
         ' An empty date or town skips the whole save, yet Command1 still closes the form.
         If IsNothing.IsNt(Data_report.Text) Or IsNothing.IsNt(DataCombo1.Text) Then Return
         If DataCombo1.Text = "" Then Return
-        ' Errors from here on are skipped, so a failed Open or Update gives no message.
-        On Error Resume Next
+        ' Errors from here on are raised to the caller.
+        On Error GoTo 0
         If Not IsNothing.IsNt(Id_Fornitore) Then
             rrcd1.Open("Select * from contatti where idcontatto = " & Id_Fornitore, cn, 3, 2)
         End If
@@ -154,9 +166,9 @@ Friend Class Anagrafica_Nato
         Call Back_Form()
     End Sub
     Private Sub DataCombo1_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataCombo1.LostFocus
-        If Not IsNothing.IsNt(C_Id) Then
+        If Not IsNothing.IsNt(C_Id) AndAlso DataCombo1.SelectedIndex >= 0 AndAlso CDbl(DataCombo1.SelectedValue) = C_Id Then
             ' The province comes from the comuni row whose idautonumber equals the last town
-            ' committed in the combo.
+            ' committed in the combo, while that town is still the one selected.
             statooprovincia.Text = CaricaValore("comuni", "DES_PROVIN", "idautonumber", C_Id)
         End If
     End Sub
