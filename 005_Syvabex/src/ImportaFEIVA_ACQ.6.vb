@@ -168,8 +168,8 @@ Partial Class ImportaFEIVA_ACQ
                     Nomesocietà.Text = C_NomeSocietà
                     Intestatario.Text = C_NomeSocietà
 
-                    ' From here to the end of the procedure, errors are skipped, so later failures
-                    ' no longer reach errore.
+                    ' From here to the end of the rows, errors are skipped. The summary pass and
+                    ' the VAT adjustment below reach errore again.
                     On Error Resume Next
                     If Not IsNt(C_Contatto) Then
 
@@ -268,6 +268,7 @@ Partial Class ImportaFEIVA_ACQ
         End With
 
 
+        On Error GoTo errore
         With rrcd1
             ' The i-th summary entry goes on the i-th row by Id. This needs at least FI rows in
             ' the table.
