@@ -161,7 +161,7 @@ Partial Public Class ImportaFEIVA_ACQ
         End If
 
         ' From here, a failing field assignment is skipped and the remaining fields and Update
-        ' still run.
+        ' still run. A failing Update is shown and ends the save.
         On Error Resume Next
         ' The company name is cut to its first 50 characters.
         rrcd1("nomesocietà").Value = Mid(Nomesocietà.Text, 1, 50)
@@ -205,7 +205,14 @@ Partial Public Class ImportaFEIVA_ACQ
         rrcd1("Mnemo").Value = rrcd1("nomesocietà").Value
 
 
+        Err.Clear()
         rrcd1.Update()
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            rrcd1.CancelUpdate()
+            rrcd1.Close()
+            Exit Sub
+        End If
 
         ' The id is read after Update and before Close. For a new row, it is the value from
         ' Id_NuovoContatto.
