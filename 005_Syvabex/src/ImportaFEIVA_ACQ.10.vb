@@ -226,7 +226,7 @@ Partial Public Class ImportaFEIVA_ACQ
         If Tipoiva Like "*V*" Then
             sql = "Select  " & _
             vbCrLf & " IdContatto, " & _
-            vbCrLf & " NomeSocietà + ' ' + Badge as nomesocietà " & _
+            vbCrLf & " NomeSocietà + ' ' + ISNULL(Badge, '') as nomesocietà " & _
             vbCrLf & " FROM contatti " & _
             vbCrLf & " Where " & _
             vbCrLf & " Exists ( SELECT  C.IdContatto FROM    contatti C " & _
@@ -239,7 +239,7 @@ Partial Public Class ImportaFEIVA_ACQ
         Else
             sql = "Select  " & _
             vbCrLf & " IdContatto, " & _
-            vbCrLf & " NomeSocietà + ' ' + Badge as nomesocietà " & _
+            vbCrLf & " NomeSocietà + ' ' + ISNULL(Badge, '') as nomesocietà " & _
             vbCrLf & " FROM contatti " & _
             vbCrLf & " Where " & _
             vbCrLf & " Exists ( SELECT  C.IdContatto FROM    contatti C " & _

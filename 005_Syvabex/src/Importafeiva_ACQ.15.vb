@@ -211,7 +211,7 @@ Partial Public Class ImportaFEIVA_ACQ
         If eventArgs.KeyCode = Keys.F8 And eventArgs.Shift = 0 Then
             sql = "SELECT  "
             sql = sql & vbCrLf & " IdContatto, "
-            sql = sql & vbCrLf & " NomeSocietà + ' ' + Badge as nomesocietà "
+            sql = sql & vbCrLf & " NomeSocietà + ' ' + ISNULL(Badge, '') as nomesocietà "
             sql = sql & vbCrLf & " FROM contatti "
             sql = sql & vbCrLf & " where "
             sql = sql & vbCrLf & " nomesocietà like '%" & Controlla_Likestringa(DcContatti.Text) & "%' "
@@ -227,7 +227,7 @@ Partial Public Class ImportaFEIVA_ACQ
             If Tipoiva Like "*V*" Then
                 sql = "Select  "
                 sql = sql & vbCrLf & " IdContatto, "
-                sql = sql & vbCrLf & " NomeSocietà + ' ' + Badge as nomesocietà "
+                sql = sql & vbCrLf & " NomeSocietà + ' ' + ISNULL(Badge, '') as nomesocietà "
                 sql = sql & vbCrLf & " FROM contatti "
                 sql = sql & vbCrLf & " Where "
                 sql = sql & vbCrLf & " Exists ( SELECT  C.IdContatto FROM    contatti C "
@@ -239,7 +239,7 @@ Partial Public Class ImportaFEIVA_ACQ
             Else
                 sql = "Select  "
                 sql = sql & vbCrLf & " IdContatto, "
-                sql = sql & vbCrLf & " NomeSocietà + ' ' + Badge as nomesocietà "
+                sql = sql & vbCrLf & " NomeSocietà + ' ' + ISNULL(Badge, '') as nomesocietà "
                 sql = sql & vbCrLf & " FROM contatti "
                 sql = sql & vbCrLf & " Where "
                 sql = sql & vbCrLf & " Exists ( SELECT  C.IdContatto FROM    contatti C "
