@@ -75,7 +75,8 @@ Chiudi_:
     ''' column index, so all index-based settings below depend on the SELECT column order.
     ''' </summary>
     Private Sub Ridimensiona()
-        On Error Resume Next
+        On Error GoTo ERR_
+        Dim Segnalato As Boolean
 
         sql = " SELECT  "
         ' The trailing numbers are grid column indexes. The two language columns become 5 and 6,
@@ -343,6 +344,8 @@ Chiudi_:
         End If
         Exit Sub
 ERR_:
+        If Not Segnalato Then MsgBox(Err.Description) : SalvaInTxtComando(sql)
+        Segnalato = True
         Resume Next
     End Sub
     Private Sub RidimensionaOLd()
