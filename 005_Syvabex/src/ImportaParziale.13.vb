@@ -12,7 +12,8 @@ Partial Friend Class ImportaParziale
     ''' import flags and Id.
     ''' </summary>
     Private Sub RidimensionaTab4()
-        On Error Resume Next
+        On Error GoTo Errore
+        Dim Segnalato As Boolean
         sql = " SELECT  "
         sql = sql + vbCrLf + "  TP.IDAutonumber"
         sql = sql + vbCrLf + "       ,Descrizione"
@@ -267,6 +268,9 @@ Partial Friend Class ImportaParziale
         DataGridP.Rows(PosDgv1).Selected = True
 
         Exit Sub
+Errore:
+        If Not Segnalato Then MsgBox(Err.Description) : SalvaInTxtComando(sql)
+        Segnalato = True
         Resume Next
     End Sub
     Private Sub TabPage2_Enter(sender As System.Object, e As System.EventArgs) Handles TabPage2.Enter

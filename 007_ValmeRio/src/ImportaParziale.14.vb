@@ -8,9 +8,10 @@ Partial Class ImportaParziale
 
     Private Sub RidimensionaTab4()
 
-        ' With On Error Resume Next every failing step is skipped, such as Rows(0) on an empty
-        ' grid or a column index past the result, and the rest of the layout still runs.
-        On Error Resume Next
+        ' Every failing step, such as a column index past the result, shows its message once,
+        ' saves the query text, and the rest of the layout still runs.
+        On Error GoTo Errore
+        Dim Segnalato As Boolean
 
 
         ' Column order in this SELECT fixes every grid index used below: 0 IDAutonumber, 1
@@ -273,7 +274,9 @@ Partial Class ImportaParziale
         End If
 
         Exit Sub
-
+Errore:
+        If Not Segnalato Then MsgBox(Err.Description) : SalvaInTxtComando(sql)
+        Segnalato = True
         Resume Next
 
     End Sub
