@@ -133,6 +133,7 @@ Partial Module ImportaInHq1
 
             rrcd1.Fields("Abi").Value = rrcd0.Fields("Abi").Value
             rrcd1.Fields("Cab").Value = rrcd0.Fields("Cab").Value
+            rrcd1.Fields("CIN").Value = rrcd0.Fields("CIN").Value
             rrcd1.Fields("cc").Value = rrcd0.Fields("cc").Value
             ' IDConto is set even on an existing row so that a row added above gets its key.
             rrcd1.Fields("idconto").Value = rrcd0.Fields("idconto").Value
@@ -161,7 +162,14 @@ Partial Module ImportaInHq1
         AggiornaSynchro(IdSource, "Import in " & DbOut & " Banche")
         Exit Sub
 Err_io:
-        Resume Next
+        Dim ErroreImport As Exception = Err.GetException()
+        If rrcd1.State <> ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        If rrcd0.State <> ObjectStateEnum.adStateClosed Then rrcd0.Close()
+        If CnS.State <> ObjectStateEnum.adStateClosed Then CnS.Close()
+        Throw ErroreImport
     End Sub
     ''' <summary>
     ''' Same flow as Import_banche for BancheSedi. Rows missing by IDConto are inserted, then every
@@ -335,7 +343,14 @@ Err_io:
         AggiornaSynchro(IdSource, "Import in " & DbOut & " Banche sedi ")
         Exit Sub
 Err_io:
-        Resume Next
+        Dim ErroreImport As Exception = Err.GetException()
+        If rrcd1.State <> ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        If rrcd0.State <> ObjectStateEnum.adStateClosed Then rrcd0.Close()
+        If CnS.State <> ObjectStateEnum.adStateClosed Then CnS.Close()
+        Throw ErroreImport
     End Sub
 
 End Module
