@@ -143,7 +143,7 @@ Partial Module ImportaInHq1
             ImportaParziale.ProgressBar1.Value = k
         End If
 
-        Do While Not rrcd0.EOF
+        Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
             Ssql = "select * from "
             Ssql = Ssql & vbCrLf & " AcquistiPagamenti"
             Ssql = Ssql & vbCrLf & " where "
@@ -271,7 +271,7 @@ errori1:
             ImportaParziale.ProgressBar1.Value = k
         End If
 
-        Do While Not rrcd0.EOF
+        Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
             Ssql = "select * from "
             Ssql = Ssql & vbCrLf & " AreaBilOng"
             Ssql = Ssql & vbCrLf & " where "
