@@ -78,7 +78,7 @@ Partial Module ImportaInHq1
                 rrcd0.MoveFirst()
                 ImportaParziale.ProgressBar1.Value = Quanti
             End If
-            Do While Not rrcd0.EOF
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
                 Ssql = "select * from "
                 Ssql = Ssql & vbCrLf & " BilancioMastri"
                 Ssql = Ssql & vbCrLf & " where "
@@ -175,7 +175,7 @@ errExit:
                 rrcd0.MoveFirst()
                 ImportaParziale.ProgressBar1.Value = Quanti
             End If
-            Do While Not rrcd0.EOF
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
                 Ssql = "select * from "
                 Ssql = Ssql & vbCrLf & " BudgetMensili"
                 Ssql = Ssql & vbCrLf & " where "
