@@ -173,7 +173,7 @@ Partial Module ImportaInHq1
                 rrcd0.MoveFirst()
                 ImportaParziale.ProgressBar1.Value = contatore1
             End If
-            Do While rrcd0.EOF = False
+            Do While rrcd0.State = ObjectStateEnum.adStateOpen AndAlso rrcd0.EOF = False
 
                 Ssql = "select * from "
                 Ssql = Ssql & vbCrLf & " BudgetsAttività"
