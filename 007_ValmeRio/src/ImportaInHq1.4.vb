@@ -214,11 +214,16 @@ Partial Module ImportaInHq1
         AggiornaSynchro(Id_SedeGlobale, "Import in " & DbOut & " Pagamenti Acquisti", "")
         Exit Sub
 
-' Any error shows its message and carries on with the next statement. A failing row does not stop
-' the loop, and the synchronisation is still logged.
+' Any error shows its message, closes the open recordsets and CnS and stops the import, so the
+' synchronisation is not logged.
 errImp:
         MsgBox(Err.Description)
-        Resume Next
+        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        If rrcd0.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd0.Close()
+        If CnS.State <> ADODB.ObjectStateEnum.adStateClosed Then CnS.Close()
 
     End Sub
     ''' <summary>
