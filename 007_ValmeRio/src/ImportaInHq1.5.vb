@@ -125,7 +125,12 @@ errori:
         Exit Sub
 errori:
         MsgBox(Err.Description)
-        Resume Next
+        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        If rrcd0.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd0.Close()
+        If CnS.State <> ADODB.ObjectStateEnum.adStateClosed Then CnS.Close()
     End Sub
     Public Sub Import_AreeProgetti(ByRef DbOut As String, ByRef DbSource As String)
         On Error GoTo errori
@@ -278,7 +283,12 @@ errori:
         Exit Sub
 errori:
         MsgBox(Err.Description)
-        Resume Next
+        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        If rrcd0.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd0.Close()
+        If CnS.State <> ADODB.ObjectStateEnum.adStateClosed Then CnS.Close()
     End Sub
     Public Sub Import_banche(ByRef DbOut As String, ByRef DbSource As String)
         On Error GoTo errori
@@ -406,9 +416,15 @@ errori:
         CnS.Close()
         AggiornaSynchro(Id_SedeGlobale, "Import in " & DbOut & " Banche", "")
         Exit Sub
-' Errors here are skipped without any message, unlike the other imports.
+' Any error shows its message, closes what is open and stops the import without the log.
 errori:
-        Resume Next
+        MsgBox(Err.Description)
+        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        If rrcd0.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd0.Close()
+        If CnS.State <> ADODB.ObjectStateEnum.adStateClosed Then CnS.Close()
     End Sub
 
 End Module
