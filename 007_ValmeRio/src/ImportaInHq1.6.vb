@@ -8,8 +8,8 @@ Partial Module ImportaInHq1
     Public Sub Import_BancheSedi(ByRef DbOut As String, ByRef DbSource As String)
 
 
-        ' Any error shows its message and Resume Next goes on with the following statement, so one
-        ' failing row does not stop the loop and the synchronisation log is still written.
+        ' Any error shows its message, closes what is open and stops the import, so the
+        ' synchronisation log is not written.
         On Error GoTo errori
         Dim f As Double
         Dim i As Double
@@ -180,7 +180,12 @@ Partial Module ImportaInHq1
         Exit Sub
 errori:
         MsgBox(Err.Description)
-        Resume Next
+        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        If rrcd0.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd0.Close()
+        If CnS.State <> ADODB.ObjectStateEnum.adStateClosed Then CnS.Close()
 
     End Sub
 
