@@ -163,18 +163,20 @@ Partial Module ImportaInHq1
 
             ' If the synchronisation table is empty, the loop does not run and the progress bar is
             ' not shown.
-            Do While rrcd0.EOF = False
+            Do While rrcd0.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd0.EOF = False
 
                 sSql = "select * from "
                 sSql = sSql & vbCrLf & " BudgetsAttività"
                 sSql = sSql & vbCrLf & " where "
-                ' The lookup matches on IdConto only, unlike the bulk insert, which matches on
-                ' IdConto and IdContatto. So an existing row with the same IdConto is overwritten,
-                ' IdContatto included.
+                ' The lookup selects on IdConto; the rows are then scanned for the same IdContatto,
+                ' as in the bulk insert.
                 sSql = sSql & vbCrLf & " IdConto = " & rrcd0("idconto").Value
                 rrcd1.Open(sSql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-                ' If no row matches, a new one is added. Otherwise the first matching row is
-                ' updated in place.
+                Do While rrcd1.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd1.EOF = False AndAlso Convert.ToString(rrcd1("idContatto").Value) <> Convert.ToString(rrcd0("idContatto").Value)
+                    rrcd1.MoveNext()
+                Loop
+                ' If no row has this IdConto and IdContatto pair, a new one is added. Otherwise the
+                ' matching row is updated in place.
                 If rrcd1.EOF = True Then
                     rrcd1.AddNew()
                 End If
@@ -236,6 +238,7 @@ Partial Module ImportaInHq1
                 ' rrcd1 is reopened with a new query on each pass, so it must be closed here
                 ' first. ADO refuses to open a recordset that is already open.
                 rrcd1.Close()
+prossimo:
 
                 ' A ProgressBar throws if Value goes above Maximum, and the sum of passo steps can
                 ' overshoot it. When the next step would pass Maximum, the bar wraps to 0. myPct
@@ -257,10 +260,16 @@ Partial Module ImportaInHq1
         ' ran.
         AggiornaSynchro(Identificasede.Id_SedeGlobale, "Import in " & DbOut & " Budget Attività", "")
         Exit Sub
-' Every error shows its message and then resumes at the next statement, so a failing row does not
-' stop the import. The later steps, including AggiornaSynchro, still run.
+' Every error shows its message. A row whose write fails is cancelled and skipped; other errors
+' resume at the next statement, so a failing row does not stop the import. The later steps,
+' including AggiornaSynchro, still run.
 errori:
         MsgBox(Err.Description)
+        If rrcd1.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then
+            rrcd1.CancelUpdate()
+            rrcd1.Close()
+            Resume prossimo
+        End If
         Resume Next
     End Sub
 
