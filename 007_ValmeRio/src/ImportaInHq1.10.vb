@@ -1,8 +1,8 @@
 Partial Module ImportaInHq1
    ''' <summary>
    ''' Copies BudgetsMae rows from DbSource into DbOut with one INSERT ... SELECT. If errorImp is
-   ''' True afterwards, the rows are copied one at a time instead. Either way the import is then
-   ''' recorded with AggiornaSynchro.
+   ''' True afterwards, the rows are copied one at a time instead. Unless an error stopped it, the
+   ''' import is then recorded with AggiornaSynchro.
    ''' </summary>
    Public Sub Import_BudgetsMae(ByRef DbOut As String, ByRef DbSource As String)
       Dim intervallo As Double
@@ -137,9 +137,11 @@ Partial Module ImportaInHq1
             sSql = "select * from "
             sSql = sSql & vbCrLf & " BudgetsMae"
             sSql = sSql & vbCrLf & " where "
-            ' Unlike the bulk copy, this matches on IdConto alone. A target row with that IdConto
-            ' is overwritten, otherwise a new one is added.
+            ' Like the bulk copy, this matches on IdConto, IdProgetto and IdContatto. A target row
+            ' with those keys is overwritten, otherwise a new one is added.
             sSql = sSql & vbCrLf & " IdConto = " & rrcd0("idconto").Value
+            sSql = sSql & vbCrLf & " and IdProgetto" & IIf(IsDBNull(rrcd0("idprogetto").Value), " IS NULL", " = " & rrcd0("idprogetto").Value)
+            sSql = sSql & vbCrLf & " and IdContatto" & IIf(IsDBNull(rrcd0("idcontatto").Value), " IS NULL", " = " & rrcd0("idcontatto").Value)
 
             rrcd1.Open(sSql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If rrcd1.EOF Then
@@ -200,14 +202,18 @@ Partial Module ImportaInHq1
          rrcd0.Close()
          CnS.Close()
       End If
-      ' Runs after either path, and also after an error, because the handler resumes at the next
-      ' statement.
+      ' Runs after either path when no error stopped the import.
       AggiornaSynchro(Identificasede.Id_SedeGlobale, "Import in " & DbOut & " Budget Globali", "")
       Exit Sub
 
 ErrorHandler:
-      ' Resume Next shows the error and carries on, so one failing row does not stop the loop.
+      ' An error is shown, what is open is closed and the import stops without the log.
       MsgBox(Err.Description)
-      Resume Next
+      If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
+         If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+         rrcd1.Close()
+      End If
+      If rrcd0.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd0.Close()
+      If CnS.State <> ADODB.ObjectStateEnum.adStateClosed Then CnS.Close()
    End Sub
 End Module
