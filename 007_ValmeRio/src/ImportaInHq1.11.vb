@@ -7,8 +7,8 @@ Partial Module ImportaInHq1
     ''' </summary>
     Public Sub Import_BudgetsMaeQuote(ByRef DbOut As String, ByRef DbSource As String)
 
-        ' Any runtime error shows its message and resumes at the next statement, so a failed step
-        ' never ends the sub. Later steps, including the log entry, still run.
+        ' Any runtime error shows its message, closes what is open and ends the sub without the log
+        ' entry.
         On Error GoTo PrivErr
 
         Dim Avanzamento As Double
@@ -345,15 +345,18 @@ Partial Module ImportaInHq1
             CnS.Close()
 
         End If
-        ' Runs whether or not the re-alignment took place, and after any error, because errors
-        ' resume at the next line.
+        ' Runs whether or not the re-alignment took place, when no error stopped the import.
         AggiornaSynchro(Id_SedeGlobale, "Import in " & DbOut & " Budget Mae - Quote", "")
         Exit Sub
 PrivErr:
         MsgBox(Err.Description)
-        ' Execution continues after the failing statement, so an error inside the loop moves on
-        ' through the remaining steps.
-        Resume Next
+        ' An error closes what is open and stops the import, so it is not logged.
+        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        If rrcd0.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd0.Close()
+        If CnS.State <> ADODB.ObjectStateEnum.adStateClosed Then CnS.Close()
 
     End Sub
 
