@@ -12,8 +12,8 @@ Partial Module ImportaInHq1
     ''' </summary>
     Public Sub Import_BudgetVenditeIncassi(ByRef DbOut As String, ByRef DbSource As String)
 
-        ' Any error shows a message box and then resumes at the next statement, so the sub carries
-        ' on and still reaches AggiornaSynchro.
+        ' Any error shows a message box, closes what is open and stops the sub before
+        ' AggiornaSynchro.
         On Error GoTo errori
         Dim Pos As Double
         Dim NumRec As Double
@@ -142,7 +142,12 @@ Partial Module ImportaInHq1
         Exit Sub
 errori:
         MsgBox(Err.Description)
-        Resume Next
+        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        If rrcd0.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd0.Close()
+        If CnS.State <> ADODB.ObjectStateEnum.adStateClosed Then CnS.Close()
 
 
     End Sub
@@ -259,7 +264,12 @@ errori:
         Exit Sub
 errori:
         MsgBox(Err.Description)
-        Resume Next
+        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        If rrcd0.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd0.Close()
+        If CnS.State <> ADODB.ObjectStateEnum.adStateClosed Then CnS.Close()
 
 
     End Sub
