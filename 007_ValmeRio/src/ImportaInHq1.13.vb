@@ -248,10 +248,14 @@ Partial Module ImportaInHq1
         AggiornaSynchro(Id_SedeGlobale, "Import in " & DbOut & " Buste Paga - dettagli", "")
         Exit Sub
 errori:
-        ' The error is shown, and Resume Next then carries on with the statement after the one
-        ' that failed.
+        ' The error is shown, what is open is closed and the import stops without the log.
         MsgBox(Err.Description)
-        Resume Next
+        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        If rrcd0.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd0.Close()
+        If CnS.State <> ADODB.ObjectStateEnum.adStateClosed Then CnS.Close()
     End Sub
 
 End Module
