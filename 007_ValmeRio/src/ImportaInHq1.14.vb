@@ -183,11 +183,15 @@ Partial Module ImportaInHq1
         Call AggiornaSynchro(Id_SedeGlobale, "Import in " & DbOut & " Buste Paga - Tasse", "")
 
         Exit Sub
-' Resume Next shows the error and carries on at the statement after the one that failed, so one
-' failing row does not end the import.
+' An error is shown, what is open is closed and the import stops without the log.
 ERR_DB:
         MsgBox(Err.Description)
-        Resume Next
+        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        If rrcd0.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd0.Close()
+        If CnS.State <> ADODB.ObjectStateEnum.adStateClosed Then CnS.Close()
     End Sub
 
     Public Sub Import_BustePagaLocoLocalCharges(ByRef DbOut As String, ByRef DbSource As String)
