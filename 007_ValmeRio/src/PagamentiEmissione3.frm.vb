@@ -439,6 +439,10 @@ vai:
             Else
                 ControllaPIva(Codice_fiscale.Text, Flag)
             End If
+            If Flag = False Then
+                Codice_fiscale.Focus()
+                Exit Sub
+            End If
         End If
         sql = "select * from contatti "
         sql = sql & vbCrLf & " where codicefiscale = '" & Replace(Trim(Codice_fiscale.Text), "'", "''") & "'"
