@@ -136,7 +136,7 @@ Errore:    ' in caso di errore
       sql += vbCrLf & ", ('PV','PAVIA')"
       sql += vbCrLf & ", ('PZ','POTENZA')"
       sql += vbCrLf & ", ('RA','RAVENNA')"
-      sql += vbCrLf & ", ('RC ','REGGIO CALABRIA')"
+      sql += vbCrLf & ", ('RC','REGGIO CALABRIA')"
       sql += vbCrLf & ", ('RE','REGGIO EMILIA')"
       sql += vbCrLf & ", ('RG','RAGUSA')"
       sql += vbCrLf & ", ('RI','RIETI')"
