@@ -145,8 +145,8 @@ Partial Public Class ImportaFE
                 rrcd1.Fields("IdTraiva").Value = 0
                 Nomesocietà.Text = C_NomeSocietà
                 Intestatario.Text = C_NomeSocietà
-                ' From here to the end of the procedure errors are skipped, so failures in later
-                ' rows, in the per-rate pass and in the VAT correction never reach L0.
+                ' From here to the end of the row 1 fields errors are skipped; after them errors
+                ' jump to L0 again.
                 On Error Resume Next
                 If Not IsNt(C_Contatto) Then
                     ' Payment terms on the form come from the contact's IDPagamento, not from
@@ -191,6 +191,7 @@ Partial Public Class ImportaFE
                 rrcd1.Fields("RitCassa").Value = C_RitCassa
                 rrcd1.Fields("IdContoRF").Value = C_ContoIrpef
                 rrcd1.Fields("IdContoCassa").Value = C_ContoCassa
+                On Error GoTo L0
             Else
                 rrcd1.Fields("NumeroLinea").Value = C_NumeroLinea(i)
                 rrcd1.Fields("Descrizione").Value = C_Descrizione(i)
