@@ -115,7 +115,7 @@ Partial Public Class ImportaFEIVA_ACQ
 				
 				rrcd1.Close()
 				
-				sql = "SELECT * FROM FE_Temp" & NomePc & " where Not idConto > 0 And (ImponibileImporto <>0 ) And Not ImponibileImporto Is NULL"
+				sql = "SELECT * FROM FE_Temp" & NomePc & " where (idConto Is NULL Or Not idConto > 0) And (ImponibileImporto <>0 ) And Not ImponibileImporto Is NULL"
 				rrcd1.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 				If Not rrcd1.EOF Then
 					rrcd1.Close()
