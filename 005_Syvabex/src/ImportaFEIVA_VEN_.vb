@@ -151,7 +151,7 @@ Partial Public Class ImportaFEIVA_VEN
         With rrcd1
             ' The same rule applies to the account. Every line with a non-zero taxable amount
             ' needs an account.
-            sql = "SELECT * FROM FE_Temp" & NomePc & " where Not idConto > 0 And (ImponibileImporto <>0 ) And Not ImponibileImporto Is NULL"
+            sql = "SELECT * FROM FE_Temp" & NomePc & " where (idConto Is NULL Or Not idConto > 0) And (ImponibileImporto <>0 ) And Not ImponibileImporto Is NULL"
             .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If Not .EOF Then
                 .Close()
