@@ -1387,10 +1387,9 @@ L0:
     ''' grid, in that order.
     ''' </summary>
     Private Sub Command8_Click(sender As Object, e As EventArgs) Handles Command8.Click
-        ' Posting is refused while any row has a nonzero taxable amount and no positive idConto.
-        ' For a NULL idConto, "Not idConto > 0" is unknown in SQL, so only 0 or negative values
-        ' match.
-        sql = "SELECT * FROM RH_" & NomePc & " where Not idConto > 0 And (ImponibileImporto <>0 ) And Not ImponibileImporto Is NULL"
+        ' Posting is refused while any row has a nonzero taxable amount and no positive idConto,
+        ' a NULL idConto included.
+        sql = "SELECT * FROM RH_" & NomePc & " where (idConto Is NULL Or Not idConto > 0) And (ImponibileImporto <>0 ) And Not ImponibileImporto Is NULL"
         rrcd1.Open(sql, cn, adOpenKeyset, adLockPessimistic)
 
         If Not rrcd1.EOF Then
