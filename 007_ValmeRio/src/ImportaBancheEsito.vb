@@ -1454,10 +1454,8 @@ Aggiorna_Err:
         ' rs is the same object as rrcd1, so the Open and Close below act on rrcd1.
         rs = rrcd1
 
-        ' Not idConto > 0 catches 0 and negative ids. Under SQL's three-valued logic, a NULL
-        ' idConto makes the condition unknown, so such rows are not counted as missing an account
-        ' here.
-        sql = "SELECT * FROM RH_" & NomePc & " where Not idConto > 0 And (ImponibileImporto <>0 ) And Not ImponibileImporto Is NULL"
+        ' A NULL, 0 or negative idConto counts as missing an account.
+        sql = "SELECT * FROM RH_" & NomePc & " where (idConto Is NULL Or Not idConto > 0) And (ImponibileImporto <>0 ) And Not ImponibileImporto Is NULL"
         rs.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If Not rs.EOF Then
             rs.Close()
