@@ -376,7 +376,7 @@ Partial Public Class ImportaFEIVA_ACQ
 			
 			Stringa = "SELECT "
 			Stringa = Stringa & vbCrLf & " IDContatto"
-			Stringa = Stringa & vbCrLf & "  , NomeSocietà + ' ' + Badge "
+			Stringa = Stringa & vbCrLf & "  , ISNULL(NomeSocietà, '') + ' ' + ISNULL(Badge, '') "
 			Stringa = Stringa & vbCrLf & " as CBadge "
 			
 			Stringa = Stringa & vbCrLf & " FROM  Contatti  "
