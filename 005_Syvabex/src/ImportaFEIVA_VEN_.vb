@@ -412,7 +412,7 @@ Partial Public Class ImportaFEIVA_VEN
 
             sqlComm = "SELECT "
             sqlComm &= vbCrLf & " IDContatto"
-            sqlComm &= vbCrLf & "  , NomeSocietà + ' ' + Badge "
+            sqlComm &= vbCrLf & "  , ISNULL(NomeSocietà, '') + ' ' + ISNULL(Badge, '') "
             sqlComm &= vbCrLf & " as CBadge "
             sqlComm &= vbCrLf & " FROM  Contatti  "
             sqlComm &= vbCrLf & " ORDER by "
