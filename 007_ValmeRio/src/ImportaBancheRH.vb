@@ -421,7 +421,7 @@ L0:
         If Not DataGrid3.Columns("CBadge") Is Nothing Then Exit Sub
         Stringa = "SELECT "
         Stringa = Stringa & vbCrLf & " IDContatto"
-        Stringa = Stringa & vbCrLf & "  , NomeSocietà + ' ' + Badge "
+        Stringa = Stringa & vbCrLf & "  , ISNULL(NomeSocietà, '') + ' ' + ISNULL(Badge, '') "
         Stringa = Stringa & vbCrLf & " as CBadge "
         Stringa = Stringa & vbCrLf & " FROM  Contatti  "
         Stringa = Stringa & vbCrLf & " ORDER by "
