@@ -461,7 +461,7 @@ ErrH:
             Sql = "SELECT "
 
             Sql &= vbNewLine & " IDContatto"
-            Sql &= vbNewLine & "  , NomeSocietà + ' ' + Badge "
+            Sql &= vbNewLine & "  , ISNULL(NomeSocietà, '') + ' ' + ISNULL(Badge, '') "
             Sql &= vbNewLine & " as CBadge "
             Sql &= vbNewLine & " FROM  Contatti  "
 
