@@ -220,6 +220,7 @@ Partial Public Class ImportaFEIVA_VEN
 
                 rrcd1("IdContoRF").Value = C_ContoIrpef
                 rrcd1("IdContoCassa").Value = C_ContoCassa
+                On Error GoTo Esci
 
 
                 '----------------------------RECORD 2 AL n ----------------------
@@ -241,7 +242,7 @@ Partial Public Class ImportaFEIVA_VEN
 
                 rrcd1("QuotaIVA").Value = Math.Round(C_PrezzoTotale(i) * C_AliquotaIVA(i) / 100, 2)
 
-                If Not IsDBNull(C_ImpRF(i)) Then rrcd1("ImpRF").Value = C_ImpRF(i)
+                If i <= UBound(C_ImpRF) AndAlso Not IsDBNull(C_ImpRF(i)) Then rrcd1("ImpRF").Value = C_ImpRF(i)
 
                 rrcd1.Fields("DataTransazione").Value = CStr(C_Data)
                 rrcd1.Fields("NumeroTransazione").Value = 0
