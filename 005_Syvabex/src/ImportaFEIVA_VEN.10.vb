@@ -205,7 +205,8 @@ Partial Public Class ImportaFEIVA_VEN
             rrcd1.Fields!indirizzopostaelettronica.Value = Indirizzopostaelettronica.Text
             rrcd1.Fields!NumeroFax.Value = Fax.Text
         End If
-        ' From here, field writes, Update and the list refresh all continue past errors.
+        ' From here, field writes and the list refresh continue past errors. A failed Update is
+        ' reported and ends the save.
         On Error Resume Next
 
         ' The name is cut to 50 characters; a 60-character name stores its first 50. Mnemo copies
@@ -257,7 +258,14 @@ Partial Public Class ImportaFEIVA_VEN
         If IsNt(Intestatario.Text) = False Then rrcd1.Fields!Intestatario.Value = Intestatario.Text
         On Error Resume Next
         rrcd1.Fields!Mnemo.Value = rrcd1.Fields!nomesocietà.Value
+        Err.Clear()
         rrcd1.Update()
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            rrcd1.CancelUpdate()
+            rrcd1.Close()
+            Exit Sub
+        End If
         ' The id is read back after Update so a new contact keeps its id for the selection below
         ' and for later loads.
         C_Contatto = rrcd1.Fields!Idcontatto.Value
@@ -298,7 +306,7 @@ Partial Public Class ImportaFEIVA_VEN
         CaricaCB2(DcContatti, sql, "nomesocietà", "idcontatto")
         On Error Resume Next
         TabPage1.Focus()
-        DcContatti.Text = CaricaValore("contatti", "nomesocietà", "idcontatto", C_Contatto)
+        DcContatti.Text = CaricaValore("contatti", "NomeSocietà + ' ' + Badge", "idcontatto", C_Contatto)
         ConPag.Text = DataPagamto.Text
 
         ' After a save the type is locked and shown in the same colour as a contact that has
