@@ -253,7 +253,7 @@ Partial Public Class ImportaFEIVA_ACQ
         Call CaricaCB2(DcContatti, sql, "nomesocietà", "idcontatto")
         On Error Resume Next
         TabPage1.Focus()
-        DcContatti.Text = CaricaValore("contatti", "nomesocietà", "idcontatto", C_Contatto)
+        DcContatti.Text = CaricaValore("contatti", "NomeSocietà + ' ' + Badge", "idcontatto", C_Contatto)
         ConPag.Text = DataPagamto.Text
         ' Once saved, the type is locked and given the same highlight as a contact with
         ' partitadoppia entries.
