@@ -293,7 +293,7 @@ Partial Public Class ImportaFE
 
         On Error Resume Next
         TabPage1.Focus()
-        DcContatti.Text = CaricaValore("contatti", "nomesocietà", "idcontatto", C_Contatto)
+        DcContatti.Text = CaricaValore("contatti", "NomeSocietà + ' ' + Badge", "idcontatto", C_Contatto)
         ConPag.Text = DataPagamto.Text
         ' Once saved, the contact type is locked and marked with this colour.
         DataTipoAnagr.Enabled = False
