@@ -104,7 +104,7 @@ Partial Public Class ImportaFEIVA_ACQ
 				
 				' Every row with a non-zero, non-NULL taxable amount needs a VAT treatment. The
 				' next query applies the same rule to the account.
-				sql = "SELECT * FROM FE_Temp" & NomePc & " where Not IdTraiva > 0 And (ImponibileImporto <>0 ) And Not ImponibileImporto Is NULL"
+				sql = "SELECT * FROM FE_Temp" & NomePc & " where (IdTraiva Is NULL Or Not IdTraiva > 0) And (ImponibileImporto <>0 ) And Not ImponibileImporto Is NULL"
 				rrcd1.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 				If Not rrcd1.EOF Then
 					rrcd1.Close()
