@@ -482,7 +482,7 @@ Partial Public Class ImportaFEIVA_VEN
             If DataGrid3.Columns("CBadge") Is Nothing Then
             Else
 
-                If Not IsDBNull(i) Then
+                If Not IsDBNull(DataGrid3.Rows(i).Cells("IdConto").Value) Then
                     Dim IdConto As Double
                     IdConto = CDbl(DataGrid3.Rows(i).Cells("IdConto").Value)
 
