@@ -195,9 +195,10 @@ Partial Public Class ImportaFEIVA_ACQ
         ' The supplier row takes the document total on the avere side (europrelievi). The cost and
         ' VAT rows below take their amounts on the dare side.
         rrcd4.Fields("europrelievi").Value = rrcd0.Fields("ImportoTotaleDocumento").Value
+        ' The currency amount takes the same total in every currency, as the cost and VAT rows
+        ' below take theirs.
+        rrcd4.Fields("importoprelievi").Value = rrcd0.Fields("ImportoTotaleDocumento").Value
 
-        ' Only for IdValuta 1001 are the currency amount fields filled here. For any other
-        ' currency they stay 0, and so do the report amounts derived from them.
         If rrcd4.Fields("IdValuta").Value = 1001 Then
             rrcd4.Fields("importodepositi").Value = 0
             rrcd4.Fields("importoprelievi").Value = rrcd0.Fields("ImportoTotaleDocumento").Value
