@@ -11,8 +11,7 @@ Partial Public Class ImportaFEIVA_VEN
     ''' later step fails.
     ''' </summary>
     Private Sub LggRegistraV()
-        ' Any error goes to Trannuovo, which shows the message and resumes at the next statement,
-        ' so the routine keeps running after a failed step.
+        ' Any error goes to Trannuovo, which shows the message and ends the routine.
         On Error GoTo Trannuovo
 
         Dim NumFatturaIva As Double
@@ -49,7 +48,6 @@ RiprovaProgressivo:
         If IsNt(NumFatturaIva) Then
             GoTo RiprovaProgressivo
         End If
-        On Error Resume Next
         ' Has no WHERE, so every temp row gets the VAT number; the queries below read it back as
         ' NumeroFatturaIVA for NumeroFattura.
         EseguiSqlComm("Update  FE_Temp" & NomePc & "  set numerofatturaIVA = " & NumFatturaIva)
@@ -761,12 +759,16 @@ RiprovaProgressivo:
         Exit Sub
 
 Trannuovo:
-        ' Shows the error and passes the last SQL text to SalvaInTxtComando. Resume Next then
-        ' continues after the failed statement, so later lines and steps still run on whatever
-        ' state is left.
+        ' Shows the error and passes the last SQL text to SalvaInTxtComando. The routine then
+        ' stops, so no further lines or steps are written; a line still being added is dropped
+        ' and the recordsets are closed.
         MsgBox(Err.Description)
         SalvaInTxtComando(sql)
-        Resume Next
+        Resume Chiudi
+Chiudi:
+        On Error Resume Next
+        rrcd4.CancelUpdate()
+        Close_rrcd()
 
     End Sub
 
