@@ -48,12 +48,11 @@ Partial Module ImportaInHq1
         CreaEseguiSpImport(Ssql)
         If errorImp = True Then
 
-            ' The fallback reads through CnS (StringaSynchro) and writes through cn. Here the
-            ' source rows are filtered by the global Id_sede, not by a parameter.
+            ' The fallback reads through CnS (StringaSynchro) and writes through cn. As in the
+            ' bulk INSERT, the source rows are not filtered by IdSedeLocale.
             CnS.Open(StringaSynchro)
 
             Ssql = "select * from CespitiConservazione"
-            Ssql = Ssql & vbCrLf & " where IdSedeLocale =" & Id_sede
             rrcd0.Open(Ssql, CnS, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
             Dim avanza As Double
