@@ -155,6 +155,7 @@ EsciDaqui:
 ' After showing the error, execution resumes at EsciDaqui so the run is still logged.
 errimport:
         MsgBox(Err.Description)
+        ChiudiRecordsetImportHq1()
         Resume EsciDaqui
 
     End Sub
@@ -162,6 +163,7 @@ errimport:
     Public Sub Import_ContattiSedi(ByRef DbOut As String, ByRef DbSource As String)
 
         On Error GoTo errimport
+        Dim InPulizia As Boolean
         Dim Percentuale As Double
         Dim Incremento As Double
 
@@ -270,6 +272,7 @@ errimport:
         rrcd0.Close()
         CnS.Close()
 primadiuscire:
+        InPulizia = True
         ' The same cleanup runs again after the row pass, so pairs that the loop re-added from the
         ' source are removed. The error handler resumes here, so the cleanup also runs after a
         ' failure.
@@ -285,6 +288,8 @@ EsciDaqui:
         Exit Sub
 errimport:
         MsgBox(Err.Description)
+        ChiudiRecordsetImportHq1()
+        If InPulizia Then Resume EsciDaqui
         Resume primadiuscire
     End Sub
 End Module
