@@ -207,8 +207,8 @@ Partial Module ImportaInHq1
             rrcd1.Fields("Quant").Value = rrcd0.Fields("Quant").Value
             rrcd1.Fields("Price").Value = rrcd0.Fields("Price").Value
 
-            ' From here to the end of the procedure, errors are skipped instead of going to
-            ' Errore, including in later loop passes and the V_vellalor updates.
+            ' From here to the IdEcon copy, errors are skipped instead of going to
+            ' Errore.
             On Error Resume Next
 
             rrcd1.Fields("IdAreaBil").Value = rrcd0.Fields("IdAreaBil").Value
@@ -221,6 +221,7 @@ Partial Module ImportaInHq1
             If Not IsDBNull(rrcd0.Fields("IdEcon").Value) Then
                 rrcd1.Fields("IdEcon").Value = rrcd0.Fields("IdEcon").Value
             End If
+            On Error GoTo Errore
 
             rrcd1.Update()
 
