@@ -14,7 +14,7 @@ Partial Module ImportaInHq1
         Dim DataMaxDefinitivo As Date
         Dim DeltaGenerazioniFatture As Short
         Dim LCount As Short
-        On Error GoTo Label_A_A
+        On Error GoTo ERR_Date
         ' This sets the first window's start. It is 1 January after the balance year when no later
         ' sync date exists, otherwise the day after the site's last sync date. DateSerial rolls
         ' Day + 1 over, so 2024-01-31 becomes 2024-02-01.
@@ -276,6 +276,10 @@ ERR_Rtn:
 
         ' After showing the error, execution continues with the statement after the failing one.
         Resume Next
+
+ERR_Date:
+        MsgBox(Err.Description)
+        Resume Exit_Rtn
 
 ERR_3:
 
