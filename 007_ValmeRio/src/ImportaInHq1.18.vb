@@ -475,7 +475,7 @@ ErrGestione:
 
 ErrGestione:
         MsgBox(Err.Description)
-        Resume Next
+        ChiudiRecordsetImportHq1()
     End Sub
 
 
