@@ -176,10 +176,8 @@ errori:
         CreaEseguiSpImport(sSql)
         If errorImp = True Then
             CnS.Open(Variabili.StringaSynchro)
+            ' As in the bulk statement, the fallback reads every row, whatever its IdSedeLocale.
             sSql = "select * from CespitiConservazione"
-            ' The fallback reads only rows whose IdSedeLocale equals Id_sede, a narrower set than
-            ' the bulk statement.
-            sSql = sSql & vbCrLf & " where IdSedeLocale =" & Id_sede
             rrcd0.Open(sSql, CnS, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
             If rrcd0.EOF = False Then
                 ImportaParziale.Comunica.Text = "CespitiConservazione"
