@@ -356,7 +356,7 @@ errori:
         sSql = sSql & vbCrLf & " where "
         sSql = sSql & vbCrLf & " DES_COMUNE = [" & DbSource & "].[dbo].[comuni].DES_COMUNE"
         sSql = sSql & vbCrLf & " AND "
-        sSql = sSql & vbCrLf & " IdStato = [" & DbSource & "].[dbo].[comuni].IdStato"
+        sSql = sSql & vbCrLf & " (IdStato = [" & DbSource & "].[dbo].[comuni].IdStato OR (IdStato IS NULL AND [" & DbSource & "].[dbo].[comuni].IdStato IS NULL))"
         sSql = sSql & vbCrLf & ")"
         CreaEseguiSpImport(sSql)
         'PULISCO EVENTUALI RECORD SPORCHI
