@@ -361,7 +361,7 @@ errorHandler:
             If Is_Coordinamento = True Then
                 If Id_SedeGlobale <> Id_sede Then
                     'SEDE SORGENTE LOCALE SE COORDINAMENTO
-                    sSql = sSql & vbCrLf & " where idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
+                    sSql = sSql & vbCrLf & If(Id_SedeGlobale = 1, " and", " where") & " idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
                 End If
             End If
             rrcd0.Open(sSql, CnS, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
