@@ -10,6 +10,8 @@ Partial Module ImportaInHq1
     Public Sub Import_NotaDettaglio(ByRef DbOut As String, ByRef DbSource As String)
         Dim Rit As Double
         Dim PlusRit As Double
+        Dim NotaPrec As Double
+        Dim Riga As Integer
         On Error GoTo errori
         Err.Clear()
         sSql = ""
@@ -73,6 +75,7 @@ Partial Module ImportaInHq1
             sSql = "select * from NotaDettaglio"
             sSql = sSql & vbCrLf & " where "
             sSql = sSql & vbCrLf & " idnota  > " & 19999999999
+            sSql = sSql & vbCrLf & " order by IdNota, idAutonumber"
             rrcd0.Open(sSql, CnS, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
             ' With no rows the progress setup is skipped and the loop body never runs.
@@ -92,13 +95,20 @@ Partial Module ImportaInHq1
                 ImportaParziale.ProgressBar1.Value = PlusRit
             End If
             Do While Not rrcd0.EOF
+                If rrcd0.Fields("IDNota").Value <> NotaPrec Then Riga = 0
+                NotaPrec = rrcd0.Fields("IDNota").Value
                 sSql = "select * from "
                 sSql = sSql & vbCrLf & " NotaDettaglio"
                 sSql = sSql & vbCrLf & " where "
                 sSql = sSql & vbCrLf & " IdNota = " & rrcd0.Fields("IDNota").Value
+                sSql = sSql & vbCrLf & " order by idAutonumber"
                 rrcd1.Open(sSql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-                ' A target row with the same IdNota is updated in place. A new row is added only
-                ' when none exists.
+                ' IdNotaDettaglio is 0 on every line, so the n-th detail line of a note updates the
+                ' n-th row the target holds for that note. A new row is added when there is none.
+                For k As Integer = 1 To Riga
+                    If Not rrcd1.EOF Then rrcd1.MoveNext()
+                Next
+                Riga = Riga + 1
                 If rrcd1.EOF Then
                     rrcd1.AddNew()
                 End If
