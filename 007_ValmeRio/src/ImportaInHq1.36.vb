@@ -12,9 +12,9 @@ Partial Module ImportaInHq1
         Dim NrErr As Short
         Dim Incremento As Short
 
-        ' Until the handler changes below, an error while working out the date range jumps
-        ' straight to the batch loop with the dates set so far.
-        On Error GoTo ContinuaImport
+        ' Until the handler changes below, an error while working out the date range shows its
+        ' message and ends the import of this branch.
+        On Error GoTo ErrDate
         NrErr = 0
         If Identificasede.Id_SedeGlobale = 1 Then
             If LaDataDefSede(C_Sede) < Funzioni_datadefinitiva.F_DataBilancio Then
@@ -268,6 +268,10 @@ ErrImport:
         MsgBox(Err.Description)
         ' After the message, execution goes on with the statement after the one that failed.
         Resume Next
+
+ErrDate:
+        MsgBox(Err.Description)
+        Resume ExitErrImport1
 
 ErrImport1:
         ' A failed batch is retried from the same DaData with a shorter span: 12, 6, 3, then 1
