@@ -185,6 +185,13 @@ Partial Module ImportaInHq1
             ' Sorting by the key triple keeps duplicate source rows next to each other. The check
             ' against the previous row's key below depends on that order.
             sSql = "select * from partitadoppiaExtra"
+            sSql = sSql & vbCrLf & " where 1 = 1 "
+            If Id_SedeGlobale = 1 Then
+                sSql = sSql & vbCrLf & " and idsedelocale > 1 "
+            End If
+            If Is_Coordinamento = True And Id_SedeGlobale <> Id_sede Then
+                sSql = sSql & vbCrLf & " and idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
+            End If
             sSql = sSql & vbCrLf & " order by "
             sSql = sSql & vbCrLf & " idsede, numerotransazione, IdProgettoRendiconto"
 
