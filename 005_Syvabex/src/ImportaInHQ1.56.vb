@@ -225,9 +225,9 @@ Errore_Import:
         Err.Clear()
         cn_temp.Open(StringaSynchro)
         ' Office 1 and state 1 are never imported.
-        If Id_sede = 1 Then Exit Sub
+        If Id_sede = 1 Then cn_temp.Close() : Exit Sub
         Dim IdStato As Double = F_StatoSede(Id_sede)
-        If IdStato = 1 Then Exit Sub
+        If IdStato = 1 Then cn_temp.Close() : Exit Sub
 
         On Error GoTo Errore_Import
 
