@@ -302,6 +302,12 @@ errori:
             Ssql = Ssql & vbCrLf & " idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
             Ssql = Ssql & vbCrLf & " and "
         End If
+        Ssql = Ssql & vbCrLf & " NOT Exists ( select ComodoAutoNumberSede  "
+        Ssql = Ssql & vbCrLf & " from [" & DbOut & "].[dbo].[PercipientiIrpef]"
+        Ssql = Ssql & vbCrLf & " where "
+        Ssql = Ssql & vbCrLf & " ComodoAutoNumberSede = [" & DbSource & "].[dbo].[PercipientiIrpef].ComodoAutoNumberSede"
+        Ssql = Ssql & vbCrLf & ")"
+        Ssql = Ssql & vbCrLf & " and "
         Ssql = Ssql & vbCrLf & " Exists ( select ComodoAutoNumberSede  "
         Ssql = Ssql & vbCrLf & " from [" & DbOut & "].[dbo].[PercipientiTesta]"
         Ssql = Ssql & vbCrLf & " where "
