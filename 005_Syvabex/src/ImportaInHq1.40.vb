@@ -6,8 +6,8 @@ Imports System.Windows.Forms
 
 Partial Module ImportaInHq1
     Sub Import_Personale(ByRef DbOut As String, ByRef DbSource As String, ByRef C_Contatto As Double, ByRef Anno As Int16)
-        ' Any failing statement shows its message and execution resumes at the next statement, so
-        ' a failed insert, open or update does not stop the remaining steps.
+        ' Any failing statement shows its message, closes what is still open and leaves the sub, so
+        ' a failed insert, open or update stops the remaining steps.
         On Error GoTo err_
 
         Dim i As Double
@@ -250,6 +250,11 @@ Partial Module ImportaInHq1
         Exit Sub
 err_:
         MsgBox(Err.Description)
-        Resume Next
+        If rrcd1.State <> ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        If rrcd0.State <> ObjectStateEnum.adStateClosed Then rrcd0.Close()
+        If cn0 IsNot Nothing AndAlso cn0.State <> ObjectStateEnum.adStateClosed Then cn0.Close()
     End Sub
 End Module
