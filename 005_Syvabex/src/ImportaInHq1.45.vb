@@ -32,7 +32,7 @@ Partial Module ImportaInHq1
         sql = sql &
                 vbCrLf & " set ReportLocked = (Select ReportLocked  "
         sql = sql &
-        vbCrLf & " From  [" & DbSource & "].[dbo].[.partitadoppia] P "
+        vbCrLf & " From  [" & DbSource & "].[dbo].[partitadoppia] P "
         sql = sql &
         vbCrLf & " Where"
         sql = sql &
@@ -66,7 +66,7 @@ Partial Module ImportaInHq1
         sql = sql &
                 vbCrLf & " set IsoValuta = (Select IsoValuta  "
         sql = sql &
-        vbCrLf & " From  [" & DbSource & "].[dbo].[.partitadoppia] P "
+        vbCrLf & " From  [" & DbSource & "].[dbo].[partitadoppia] P "
         sql = sql &
         vbCrLf & " Where"
         sql = sql &
@@ -100,7 +100,7 @@ Partial Module ImportaInHq1
         sql = sql &
                 vbCrLf & " set DareRendiconto = (Select DareRendiconto  "
         sql = sql &
-        vbCrLf & " From  [" & DbSource & "].[dbo].[.partitadoppia] P "
+        vbCrLf & " From  [" & DbSource & "].[dbo].[partitadoppia] P "
         sql = sql &
         vbCrLf & " Where"
         sql = sql &
@@ -136,7 +136,7 @@ Partial Module ImportaInHq1
         sql = sql &
                 vbCrLf & " set AvereRendiconto = (Select AvereRendiconto  "
         sql = sql &
-        vbCrLf & " From  [" & DbSource & "].[dbo].[.partitadoppia] P "
+        vbCrLf & " From  [" & DbSource & "].[dbo].[partitadoppia] P "
         sql = sql &
         vbCrLf & " Where"
         sql = sql &
