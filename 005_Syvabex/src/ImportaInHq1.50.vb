@@ -220,7 +220,7 @@ errori:
 
 
         If F_Coordinamento(Id_SedeGlobale) And Not Id_SedeGlobale = VariabiliComuni.Id_sede Then
-            Ssql = Ssql & vbCrLf & " where idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
+            Ssql = Ssql & vbCrLf & If(Id_SedeGlobale = 1, " and", " where") & " idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
         Else
         End If
 
