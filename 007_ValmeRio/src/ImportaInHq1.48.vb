@@ -223,7 +223,13 @@ Module ImportaInHq1
         Exit Sub
 errorHandler:
         MsgBox(Err.Description)
-        Resume Next
+        Resume Chiusura
+Chiusura:
+        On Error Resume Next
+        rrcd1.CancelUpdate()
+        If rrcd1.State = ADODB.ObjectStateEnum.adStateOpen Then rrcd1.Close()
+        If rrcd0.State = ADODB.ObjectStateEnum.adStateOpen Then rrcd0.Close()
+        If CnS.State = ADODB.ObjectStateEnum.adStateOpen Then CnS.Close()
     End Sub
     ''' <summary>
     ''' Adds suppliers whose ComodoAutoNumberSede is not yet in the target. The bulk path never
@@ -276,7 +282,7 @@ errorHandler:
                 sSql = sSql & vbCrLf & " idsedelocale > 1 "
             End If
             If Is_Coordinamento = True And Not Id_SedeGlobale = Id_sede Then
-                sSql = sSql & vbCrLf & " where idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
+                sSql = sSql & vbCrLf & If(Id_SedeGlobale = 1, " and", " where") & " idsedelocale > 1 and not idsedelocale = " & Id_SedeGlobale
             End If
             rrcd0.Open(sSql, CnS, ADODB.CursorTypeEnum.adOpenKeyset,
                        ADODB.LockTypeEnum.adLockPessimistic)
@@ -321,7 +327,13 @@ errorHandler:
         Exit Sub
 errorHandler:
         MsgBox(Err.Description)
-        Resume Next
+        Resume Chiusura
+Chiusura:
+        On Error Resume Next
+        rrcd1.CancelUpdate()
+        If rrcd1.State = ADODB.ObjectStateEnum.adStateOpen Then rrcd1.Close()
+        If rrcd0.State = ADODB.ObjectStateEnum.adStateOpen Then rrcd0.Close()
+        If CnS.State = ADODB.ObjectStateEnum.adStateOpen Then CnS.Close()
     End Sub
     Public Sub Import_ContattiRaggruppa(ByRef DbOut As String, ByRef DbSource As String)
         On Error GoTo errorHandler
