@@ -165,18 +165,21 @@ Partial Module ImportaInHq1
             rrcd0.Close()
             CnS.Close()
         End If
-        ' The sync is logged after either path, including after row errors that were resumed.
+        ' The sync is logged after either path.
         AggiornaSynchro(Id_SedeGlobale, "Import in " & DbOut & " Percipienti - Pagamenti", "")
 
         Exit Sub
 errori:
         MsgBox(Err.Description)
-        If errorImp = True And (CnS.State = ADODB.ObjectStateEnum.adStateClosed Or rrcd0.State = ADODB.ObjectStateEnum.adStateClosed) Then
-            If CnS.State <> ADODB.ObjectStateEnum.adStateClosed Then CnS.Close()
-            Exit Sub
+        Resume Chiudi
+Chiudi:
+        On Error Resume Next
+        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            rrcd1.CancelUpdate()
+            rrcd1.Close()
         End If
-        ' Execution continues after the failing statement, so one bad row does not stop the loop.
-        Resume Next
+        If rrcd0.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd0.Close()
+        If errorImp And CnS.State <> ADODB.ObjectStateEnum.adStateClosed Then CnS.Close()
 
     End Sub
 End Module
