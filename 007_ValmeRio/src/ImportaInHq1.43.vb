@@ -101,9 +101,15 @@ Aggiornasyn:
         Exit Sub
 errori:
         MsgBox(Err.Description)
-        ' After an error the message is shown and execution continues at the next statement, so a
-        ' failing row or step is skipped rather than stopping the import.
-        Resume Next
+        ' After the message the open objects are closed and the sub ends, so the synchronization step is
+        ' not recorded.
+        If rrcd1.State = ADODB.ObjectStateEnum.adStateOpen Then
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        If rrcd0.State = ADODB.ObjectStateEnum.adStateOpen Then rrcd0.Close()
+        If CnS.State = ADODB.ObjectStateEnum.adStateOpen Then CnS.Close()
+        Exit Sub
     End Sub
 
 End Module
