@@ -331,7 +331,7 @@ ERR_Renamed:
                 ImportaParziale.ProgressBar1.Value = CInt(pTemp)
             End If
 
-            Do While Not rrcd0.EOF
+            Do While rrcd0.State = ObjectStateEnum.adStateOpen AndAlso Not rrcd0.EOF
                 sSql = "select * from "
                 sSql = sSql & vbCrLf & " ProgettiDettaglioRecuperi"
                 sSql = sSql & vbCrLf & " where "
