@@ -2,8 +2,8 @@ Partial Module ImportaInHq1
     ''' <summary>
     ''' Brings branch currencies from the synchro database (CnS) into the headquarters database
     ''' (cn), matching them by description. When a description already exists under another id, the
-    ''' branch id is remapped to the headquarters id. Each error is shown and execution resumes at
-    ''' the next statement, so one bad row does not stop the loop.
+    ''' branch id is remapped to the headquarters id. Each error is shown, then the open recordsets
+    ''' and CnS are closed and the import of this table stops.
     ''' </summary>
     Public Sub Import_valute(ByRef DbOut As String, ByRef DbSource As String)
         On Error GoTo errori
@@ -102,7 +102,16 @@ Partial Module ImportaInHq1
         Exit Sub
 errori:
         MsgBox(Err.Description)
-        Resume Next
+        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        If rrcd0.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            If rrcd0.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd0.CancelUpdate()
+            rrcd0.Close()
+        End If
+        If CnS.State <> ADODB.ObjectStateEnum.adStateClosed Then CnS.Close()
+        Exit Sub
     End Sub
     ''' <summary>
     ''' Rewrites every currency reference in the synchro database from idOr to IdNew. It only runs
