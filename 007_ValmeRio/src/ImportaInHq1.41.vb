@@ -244,10 +244,15 @@ Partial Module ImportaInHq1
             cDest.Close()
         End If
         Exit Sub
-' Every error shows its message and then resumes at the statement after the failing one. The
-' remaining steps still run after a failure.
+' Every error shows its message, closes what is still open and leaves the sub, so the remaining
+' steps do not run after a failure.
 errorHandler:
         MsgBox(Err.Description)
-        Resume Next
+        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        If rrcd0.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd0.Close()
+        If cDest IsNot Nothing AndAlso cDest.State <> ADODB.ObjectStateEnum.adStateClosed Then cDest.Close()
     End Sub
 End Module
