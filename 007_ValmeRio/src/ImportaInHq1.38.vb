@@ -264,6 +264,12 @@ errHandler:
             sSql = sSql & vbCrLf & " and "
         End If
 
+        sSql = sSql & vbCrLf & " NOT Exists ( select ComodoAutoNumberSede  "
+        sSql = sSql & vbCrLf & " from [" & DbOut & "].[dbo].[PercipientiIrpef]"
+        sSql = sSql & vbCrLf & " where "
+        sSql = sSql & vbCrLf & " ComodoAutoNumberSede = [" & DbSource & "].[dbo].[PercipientiIrpef].ComodoAutoNumberSede"
+        sSql = sSql & vbCrLf & ")"
+        sSql = sSql & vbCrLf & " and "
         sSql = sSql & vbCrLf & " Exists ( select ComodoAutoNumberSede  "
         sSql = sSql & vbCrLf & " from [" & DbOut & "].[dbo].[PercipientiTesta]"
         sSql = sSql & vbCrLf & " where "
