@@ -42,8 +42,8 @@ Partial Friend Class ImportaParziale
         cn.Execute("Delete from cambifissi where IdValutaReport =0")
         cn.Execute("Delete from Cambifissi where IdProgetto =0")
         cn.Execute("DELETE FROM CambiFissi where idValuta <> IdValutaReport and tasso = 1 and not idValuta = 1002")
-        cn.Execute("DELETE FROM CambiFissi where idValuta <> IdValutaReport and tasso = 1 " & _
-                   "and not idValuta = 1002 and NOT IdValutaReport = 1001")
+        cn.Execute("DELETE FROM CambiFissi where idValuta <> 1001 and tasso = 1 " & _
+                   "and idValuta = 1002 and IdValutaReport = 1001")
 
         ' This cleanup runs on the synchronised database, which is the source of the rows copied
         ' below.

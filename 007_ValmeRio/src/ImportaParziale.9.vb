@@ -55,7 +55,7 @@ Partial Class ImportaParziale
         cn.Execute("Delete from cambifissi where IdValutaReport =0")
         cn.Execute("Delete from Cambifissi where IdProgetto =0")
         cn.Execute("DELETE FROM CambiFissi where idValuta <> IdValutaReport and tasso = 1 and not idValuta = 1002")
-        cn.Execute("DELETE FROM CambiFissi where idValuta <> IdValutaReport and tasso = 1 and not idValuta = 1002 and NOT Year(Inizio) = 2024")
+        cn.Execute("DELETE FROM CambiFissi where idValuta <> 1001 and tasso = 1 and idValuta = 1002 and NOT Year(Inizio) = 2024")
         cn_Synchro.Execute("Delete from Cambifissi where IdProgetto =0")
         cn_Synchro.Execute("DELETE FROM CambiFissi where idValuta <> IdValutaReport and tasso = 1 and not idValuta = 1002")
         cn_Synchro.Execute("DELETE FROM CambiFissi where idValuta <> 1001 and tasso = 1 and idValuta = 1002 and NOT Year(Inizio) = 2024")
