@@ -161,7 +161,7 @@ Partial Public Class ImportaFEIVA_ACQ
         End If
 
         ' From here, a failing field assignment is skipped and the remaining fields and Update
-        ' still run.
+        ' still run. A failing Update is shown and ends the save.
         On Error Resume Next
         ' The company name is cut to its first 50 characters.
         rrcd1("nomesocietà").Value = Mid(Nomesocietà.Text, 1, 50)
@@ -205,7 +205,14 @@ Partial Public Class ImportaFEIVA_ACQ
         rrcd1("Mnemo").Value = rrcd1("nomesocietà").Value
 
 
+        Err.Clear()
         rrcd1.Update()
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            rrcd1.CancelUpdate()
+            rrcd1.Close()
+            Exit Sub
+        End If
 
         ' The id is read after Update and before Close. For a new row, it is the value from
         ' Id_NuovoContatto.
@@ -219,7 +226,7 @@ Partial Public Class ImportaFEIVA_ACQ
         If Tipoiva Like "*V*" Then
             sql = "Select  " & _
             vbCrLf & " IdContatto, " & _
-            vbCrLf & " NomeSocietà + ' ' + Badge as nomesocietà " & _
+            vbCrLf & " NomeSocietà + ' ' + ISNULL(Badge, '') as nomesocietà " & _
             vbCrLf & " FROM contatti " & _
             vbCrLf & " Where " & _
             vbCrLf & " Exists ( SELECT  C.IdContatto FROM    contatti C " & _
@@ -232,7 +239,7 @@ Partial Public Class ImportaFEIVA_ACQ
         Else
             sql = "Select  " & _
             vbCrLf & " IdContatto, " & _
-            vbCrLf & " NomeSocietà + ' ' + Badge as nomesocietà " & _
+            vbCrLf & " NomeSocietà + ' ' + ISNULL(Badge, '') as nomesocietà " & _
             vbCrLf & " FROM contatti " & _
             vbCrLf & " Where " & _
             vbCrLf & " Exists ( SELECT  C.IdContatto FROM    contatti C " & _
@@ -246,7 +253,7 @@ Partial Public Class ImportaFEIVA_ACQ
         Call CaricaCB2(DcContatti, sql, "nomesocietà", "idcontatto")
         On Error Resume Next
         TabPage1.Focus()
-        DcContatti.Text = CaricaValore("contatti", "nomesocietà", "idcontatto", C_Contatto)
+        DcContatti.Text = CaricaValore("contatti", "NomeSocietà + ' ' + Badge", "idcontatto", C_Contatto)
         ConPag.Text = DataPagamto.Text
         ' Once saved, the type is locked and given the same highlight as a contact with
         ' partitadoppia entries.

@@ -46,14 +46,18 @@ Partial Public Class ImportaFEIVA_ACQ
         Loop While IsNt(LaRigaDocumento)
 
         ' From here until the handler is restored, a failing statement is skipped silently and the
-        ' next one runs.
+        ' next one runs, except that a failure setting the VAT number ends the posting.
         On Error Resume Next
         ' Must run before the temp rows are read, because every posted row takes NumeroFattura
         ' from the NumeroFatturaIVA column set here.
-        Call EseguiSqlComm("Update  FE_Temp" & NomePc & "  set numerofatturaIVA = " & LaRigaDocumento)
+        cn.Execute("Update  FE_Temp" & NomePc & "  set numerofatturaIVA = " & LaRigaDocumento)
+        If Err.Number <> 0 Then
+            Call MsgBox(Err.Description)
+            Exit Sub
+        End If
 
         ' The journal number is taken and shown after the VAT number. Every row written later
-        ' carries it in numerotransazione.
+        ' carries it in numerotransazione; AggiornaProgressivoPrimaNota retries until it has one.
         Call AggiornaProgressivoPrimaNota(NumeroRegistrazione)
         Call MsgBox("Num. Reg. " & NumeroRegistrazione)
 
@@ -191,9 +195,10 @@ Partial Public Class ImportaFEIVA_ACQ
         ' The supplier row takes the document total on the avere side (europrelievi). The cost and
         ' VAT rows below take their amounts on the dare side.
         rrcd4.Fields("europrelievi").Value = rrcd0.Fields("ImportoTotaleDocumento").Value
+        ' The currency amount takes the same total in every currency, as the cost and VAT rows
+        ' below take theirs.
+        rrcd4.Fields("importoprelievi").Value = rrcd0.Fields("ImportoTotaleDocumento").Value
 
-        ' Only for IdValuta 1001 are the currency amount fields filled here. For any other
-        ' currency they stay 0, and so do the report amounts derived from them.
         If rrcd4.Fields("IdValuta").Value = 1001 Then
             rrcd4.Fields("importodepositi").Value = 0
             rrcd4.Fields("importoprelievi").Value = rrcd0.Fields("ImportoTotaleDocumento").Value

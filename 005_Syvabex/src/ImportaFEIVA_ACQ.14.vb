@@ -104,7 +104,7 @@ Partial Public Class ImportaFEIVA_ACQ
 				
 				' Every row with a non-zero, non-NULL taxable amount needs a VAT treatment. The
 				' next query applies the same rule to the account.
-				sql = "SELECT * FROM FE_Temp" & NomePc & " where Not IdTraiva > 0 And (ImponibileImporto <>0 ) And Not ImponibileImporto Is NULL"
+				sql = "SELECT * FROM FE_Temp" & NomePc & " where (IdTraiva Is NULL Or Not IdTraiva > 0) And (ImponibileImporto <>0 ) And Not ImponibileImporto Is NULL"
 				rrcd1.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 				If Not rrcd1.EOF Then
 					rrcd1.Close()
@@ -115,7 +115,7 @@ Partial Public Class ImportaFEIVA_ACQ
 				
 				rrcd1.Close()
 				
-				sql = "SELECT * FROM FE_Temp" & NomePc & " where Not idConto > 0 And (ImponibileImporto <>0 ) And Not ImponibileImporto Is NULL"
+				sql = "SELECT * FROM FE_Temp" & NomePc & " where (idConto Is NULL Or Not idConto > 0) And (ImponibileImporto <>0 ) And Not ImponibileImporto Is NULL"
 				rrcd1.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 				If Not rrcd1.EOF Then
 					rrcd1.Close()
@@ -201,6 +201,7 @@ Partial Public Class ImportaFEIVA_ACQ
 						LggRegistraPag()
 					End If
 				End If
+				If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical) : Err.Clear()
 				
 				'FINE PAGAMENTO 
 				
@@ -242,6 +243,7 @@ Partial Public Class ImportaFEIVA_ACQ
 				RidimensionaPiede()
 				RidimensionaXML()
 				AzzeraAnagrafica()
+				If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical) : Err.Clear()
 			End If
 		End If
 		
@@ -374,7 +376,7 @@ Partial Public Class ImportaFEIVA_ACQ
 			
 			Stringa = "SELECT "
 			Stringa = Stringa & vbCrLf & " IDContatto"
-			Stringa = Stringa & vbCrLf & "  , NomeSocietà + ' ' + Badge "
+			Stringa = Stringa & vbCrLf & "  , ISNULL(NomeSocietà, '') + ' ' + ISNULL(Badge, '') "
 			Stringa = Stringa & vbCrLf & " as CBadge "
 			
 			Stringa = Stringa & vbCrLf & " FROM  Contatti  "
@@ -438,7 +440,7 @@ Partial Public Class ImportaFEIVA_ACQ
 				End If
 				If Not DataGrid3.Columns("CBadge") Is Nothing Then
 					
-					If Not IsDBNull(i) Then
+					If Not IsDBNull(DataGrid3.Rows(i).Cells("IdConto").Value) Then
 						Dim ck As Double : ck = DataGrid3.Rows(i).Cells("IdConto").Value
 						' Accounts that do not use badges get a yellow badge cell, and their
 						' work-table badge is cleared.
@@ -491,7 +493,7 @@ Partial Public Class ImportaFEIVA_ACQ
 				DataGrid1.Rows(i).Selected = True
 				If Not IsNothing.IsNt(DataGrid1.Rows(i).Cells("Check1").Value) Then
 					Stringa = DataGrid1.Rows(i).Cells("Check1").Value
-					Dim bl As DataGridViewComboBoxCell : bl = w.Cells("Blined")
+					Dim bl As DataGridViewComboBoxCell : bl = DataGrid1.Rows(i).Cells("Blined")
 					bl.Value = Stringa
 					
 				End If

@@ -137,7 +137,7 @@ Partial Public Class ImportaFEIVA_VEN
         ' Any line with a non-zero taxable amount but no VAT treatment blocks the import. Lines
         ' whose taxable amount is zero or NULL are exempt.
         With rrcd1
-            sql = "SELECT * FROM FE_Temp" & NomePc & " where Not IdTraiva > 0 And (ImponibileImporto <>0 ) And Not ImponibileImporto Is NULL"
+            sql = "SELECT * FROM FE_Temp" & NomePc & " where (IdTraiva Is NULL Or Not IdTraiva > 0) And (ImponibileImporto <>0 ) And Not ImponibileImporto Is NULL"
             .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If Not .EOF Then
                 .Close()
@@ -151,7 +151,7 @@ Partial Public Class ImportaFEIVA_VEN
         With rrcd1
             ' The same rule applies to the account. Every line with a non-zero taxable amount
             ' needs an account.
-            sql = "SELECT * FROM FE_Temp" & NomePc & " where Not idConto > 0 And (ImponibileImporto <>0 ) And Not ImponibileImporto Is NULL"
+            sql = "SELECT * FROM FE_Temp" & NomePc & " where (idConto Is NULL Or Not idConto > 0) And (ImponibileImporto <>0 ) And Not ImponibileImporto Is NULL"
             .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If Not .EOF Then
                 .Close()
@@ -349,11 +349,11 @@ Partial Public Class ImportaFEIVA_VEN
             ColBLine.Width = 300
             DataGrid3.Columns("BLine").Visible = True
             ' The badge and VAT columns are added only together with the first account column.
+            AddComboIdTraiva()
             If L_BadgeCol Then
                 AddComboBadge()
                 FillCella()
             End If
-            AddComboIdTraiva()
         End If
 
     End Sub
@@ -412,7 +412,7 @@ Partial Public Class ImportaFEIVA_VEN
 
             sqlComm = "SELECT "
             sqlComm &= vbCrLf & " IDContatto"
-            sqlComm &= vbCrLf & "  , NomeSocietà + ' ' + Badge "
+            sqlComm &= vbCrLf & "  , ISNULL(NomeSocietà, '') + ' ' + ISNULL(Badge, '') "
             sqlComm &= vbCrLf & " as CBadge "
             sqlComm &= vbCrLf & " FROM  Contatti  "
             sqlComm &= vbCrLf & " ORDER by "
@@ -482,7 +482,7 @@ Partial Public Class ImportaFEIVA_VEN
             If DataGrid3.Columns("CBadge") Is Nothing Then
             Else
 
-                If Not IsDBNull(i) Then
+                If Not IsDBNull(DataGrid3.Rows(i).Cells("IdConto").Value) Then
                     Dim IdConto As Double
                     IdConto = CDbl(DataGrid3.Rows(i).Cells("IdConto").Value)
 
