@@ -222,11 +222,7 @@ ErroreModulo:
 
         Resume Chiusura
 Chiusura:
-        On Error Resume Next
-        rrcd1.CancelUpdate()
-        If rrcd1.State = ADODB.ObjectStateEnum.adStateOpen Then rrcd1.Close()
-        If rrcd0.State = ADODB.ObjectStateEnum.adStateOpen Then rrcd0.Close()
-        If CnS.State = ADODB.ObjectStateEnum.adStateOpen Then CnS.Close()
+        ChiudiRecordsetImportHq1()
     End Sub
     ''' <summary>
     ''' Copies resources whose ComodoAutoNumberSede is not yet in DbOut. The batch never deletes or
@@ -352,10 +348,6 @@ ErroreModulo:
 
         Resume Chiusura
 Chiusura:
-        On Error Resume Next
-        rrcd1.CancelUpdate()
-        If rrcd1.State = ADODB.ObjectStateEnum.adStateOpen Then rrcd1.Close()
-        If rrcd0.State = ADODB.ObjectStateEnum.adStateOpen Then rrcd0.Close()
-        If CnS.State = ADODB.ObjectStateEnum.adStateOpen Then CnS.Close()
+        ChiudiRecordsetImportHq1()
     End Sub
 End Module

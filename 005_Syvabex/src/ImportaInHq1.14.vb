@@ -153,12 +153,7 @@ Partial Module ImportaInHq1
 ' AggiornaSynchro does not run after an error.
 err_import_BudgetVenditeIncassi:
         MsgBox(Err.Description)
-        If rrcd1.State <> ObjectStateEnum.adStateClosed Then
-            If rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
-            rrcd1.Close()
-        End If
-        If rrcd0.State <> ObjectStateEnum.adStateClosed Then rrcd0.Close()
-        If CnS.State <> ObjectStateEnum.adStateClosed Then CnS.Close()
+        ChiudiRecordsetImportHq1()
         Exit Sub
     End Sub
 
@@ -289,12 +284,7 @@ err_import_BudgetVenditeIncassi:
 ' An error stops the import here, closes what is open and skips the sync log.
 err_import_BudgetVenditeMensili:
         MsgBox(Err.Description)
-        If rrcd1.State <> ObjectStateEnum.adStateClosed Then
-            If rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
-            rrcd1.Close()
-        End If
-        If rrcd0.State <> ObjectStateEnum.adStateClosed Then rrcd0.Close()
-        If CnS.State <> ObjectStateEnum.adStateClosed Then CnS.Close()
+        ChiudiRecordsetImportHq1()
         Exit Sub
     End Sub
 

@@ -238,12 +238,7 @@ Partial Module ImportaInHq1
         Exit Sub
 MyEr:
         MsgBox(Err.Description)
-        If rrcd1.State <> ObjectStateEnum.adStateClosed Then
-            If rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
-            rrcd1.Close()
-        End If
-        If rrcd0.State <> ObjectStateEnum.adStateClosed Then rrcd0.Close()
-        If CnS.State <> ObjectStateEnum.adStateClosed Then CnS.Close()
+        ChiudiRecordsetImportHq1()
         Exit Sub
 
     End Sub
@@ -437,12 +432,7 @@ MyEr:
         Exit Sub
 MyEr:
         MsgBox(Err.Description)
-        If rrcd1.State <> ObjectStateEnum.adStateClosed Then
-            If rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
-            rrcd1.Close()
-        End If
-        If rrcd0.State <> ObjectStateEnum.adStateClosed Then rrcd0.Close()
-        If CnS.State <> ObjectStateEnum.adStateClosed Then CnS.Close()
+        ChiudiRecordsetImportHq1()
         Exit Sub
 
     End Sub

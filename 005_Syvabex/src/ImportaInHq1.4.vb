@@ -276,12 +276,7 @@ errore_locale:
 
         ' Every error shows a message and stops the import. Open recordsets and the connection are
         ' closed, and no log entry is written for the branch that failed.
-        If rrcd1.State <> ObjectStateEnum.adStateClosed Then
-            If rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
-            rrcd1.Close()
-        End If
-        If rrcd0.State <> ObjectStateEnum.adStateClosed Then rrcd0.Close()
-        If CnS.State <> ObjectStateEnum.adStateClosed Then CnS.Close()
+        ChiudiRecordsetImportHq1()
         Exit Sub
     End Sub
 

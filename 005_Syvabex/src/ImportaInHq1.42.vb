@@ -104,12 +104,7 @@ errori:
         MsgBox(Err.Description)
         ' After the message the open objects are closed and the sub ends, so the synchronization step is
         ' not recorded.
-        If rrcd1.State = ADODB.ObjectStateEnum.adStateOpen Then
-            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
-            rrcd1.Close()
-        End If
-        If rrcd0.State = ADODB.ObjectStateEnum.adStateOpen Then rrcd0.Close()
-        If CnS.State = ADODB.ObjectStateEnum.adStateOpen Then CnS.Close()
+        ChiudiRecordsetImportHq1()
         Exit Sub
 
 

@@ -224,12 +224,7 @@ L1:
         Exit Sub
 L0:
         MsgBox(Err.Description)
-        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
-            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
-            rrcd1.Close()
-        End If
-        If rrcd0.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd0.Close()
-        If CnS.State <> ADODB.ObjectStateEnum.adStateClosed Then CnS.Close()
+        ChiudiRecordsetImportHq1()
     End Sub
 
 
@@ -427,12 +422,7 @@ L0:
         Exit Sub
 L0:
         MsgBox(Err.Description)
-        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
-            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
-            rrcd1.Close()
-        End If
-        If rrcd0.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd0.Close()
-        If CnS.State <> ADODB.ObjectStateEnum.adStateClosed Then CnS.Close()
+        ChiudiRecordsetImportHq1()
     End Sub
 
 

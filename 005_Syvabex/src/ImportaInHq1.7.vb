@@ -163,12 +163,7 @@ Partial Module ImportaInHq1
         Exit Sub
 Err_io:
         Dim ErroreImport As Exception = Err.GetException()
-        If rrcd1.State <> ObjectStateEnum.adStateClosed Then
-            If rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
-            rrcd1.Close()
-        End If
-        If rrcd0.State <> ObjectStateEnum.adStateClosed Then rrcd0.Close()
-        If CnS.State <> ObjectStateEnum.adStateClosed Then CnS.Close()
+        ChiudiRecordsetImportHq1()
         Throw ErroreImport
     End Sub
     ''' <summary>
@@ -344,12 +339,7 @@ Err_io:
         Exit Sub
 Err_io:
         Dim ErroreImport As Exception = Err.GetException()
-        If rrcd1.State <> ObjectStateEnum.adStateClosed Then
-            If rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
-            rrcd1.Close()
-        End If
-        If rrcd0.State <> ObjectStateEnum.adStateClosed Then rrcd0.Close()
-        If CnS.State <> ObjectStateEnum.adStateClosed Then CnS.Close()
+        ChiudiRecordsetImportHq1()
         Throw ErroreImport
     End Sub
 

@@ -142,12 +142,7 @@ Partial Module ImportaInHq1
         Exit Sub
 errori:
         MsgBox(Err.Description)
-        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
-            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
-            rrcd1.Close()
-        End If
-        If rrcd0.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd0.Close()
-        If CnS.State <> ADODB.ObjectStateEnum.adStateClosed Then CnS.Close()
+        ChiudiRecordsetImportHq1()
 
 
     End Sub
@@ -264,12 +259,7 @@ errori:
         Exit Sub
 errori:
         MsgBox(Err.Description)
-        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
-            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
-            rrcd1.Close()
-        End If
-        If rrcd0.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd0.Close()
-        If CnS.State <> ADODB.ObjectStateEnum.adStateClosed Then CnS.Close()
+        ChiudiRecordsetImportHq1()
 
 
     End Sub

@@ -250,12 +250,7 @@ Partial Module ImportaInHq1
 errori:
         ' The error is shown, what is open is closed and the import stops without the log.
         MsgBox(Err.Description)
-        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
-            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
-            rrcd1.Close()
-        End If
-        If rrcd0.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd0.Close()
-        If CnS.State <> ADODB.ObjectStateEnum.adStateClosed Then CnS.Close()
+        ChiudiRecordsetImportHq1()
     End Sub
 
 End Module

@@ -225,11 +225,7 @@ errorHandler:
         MsgBox(Err.Description)
         Resume Chiusura
 Chiusura:
-        On Error Resume Next
-        rrcd1.CancelUpdate()
-        If rrcd1.State = ADODB.ObjectStateEnum.adStateOpen Then rrcd1.Close()
-        If rrcd0.State = ADODB.ObjectStateEnum.adStateOpen Then rrcd0.Close()
-        If CnS.State = ADODB.ObjectStateEnum.adStateOpen Then CnS.Close()
+        ChiudiRecordsetImportHq1()
     End Sub
     ''' <summary>
     ''' Adds suppliers whose ComodoAutoNumberSede is not yet in the target. The bulk path never
@@ -329,11 +325,7 @@ errorHandler:
         MsgBox(Err.Description)
         Resume Chiusura
 Chiusura:
-        On Error Resume Next
-        rrcd1.CancelUpdate()
-        If rrcd1.State = ADODB.ObjectStateEnum.adStateOpen Then rrcd1.Close()
-        If rrcd0.State = ADODB.ObjectStateEnum.adStateOpen Then rrcd0.Close()
-        If CnS.State = ADODB.ObjectStateEnum.adStateOpen Then CnS.Close()
+        ChiudiRecordsetImportHq1()
     End Sub
     Public Sub Import_ContattiRaggruppa(ByRef DbOut As String, ByRef DbSource As String)
         On Error GoTo errorHandler

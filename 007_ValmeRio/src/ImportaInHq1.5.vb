@@ -125,12 +125,7 @@ errori:
         Exit Sub
 errori:
         MsgBox(Err.Description)
-        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
-            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
-            rrcd1.Close()
-        End If
-        If rrcd0.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd0.Close()
-        If CnS.State <> ADODB.ObjectStateEnum.adStateClosed Then CnS.Close()
+        ChiudiRecordsetImportHq1()
     End Sub
     Public Sub Import_AreeProgetti(ByRef DbOut As String, ByRef DbSource As String)
         On Error GoTo errori
@@ -283,12 +278,7 @@ errori:
         Exit Sub
 errori:
         MsgBox(Err.Description)
-        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
-            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
-            rrcd1.Close()
-        End If
-        If rrcd0.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd0.Close()
-        If CnS.State <> ADODB.ObjectStateEnum.adStateClosed Then CnS.Close()
+        ChiudiRecordsetImportHq1()
     End Sub
     Public Sub Import_banche(ByRef DbOut As String, ByRef DbSource As String)
         On Error GoTo errori
@@ -419,12 +409,7 @@ errori:
 ' Any error shows its message, closes what is open and stops the import without the log.
 errori:
         MsgBox(Err.Description)
-        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
-            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
-            rrcd1.Close()
-        End If
-        If rrcd0.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd0.Close()
-        If CnS.State <> ADODB.ObjectStateEnum.adStateClosed Then CnS.Close()
+        ChiudiRecordsetImportHq1()
     End Sub
 
 End Module
