@@ -50,38 +50,6 @@ Public Class SvisteIssue68bTests
         Return c.Items.Cast(Of Object).Select(Function(x) c.GetItemText(x).Trim()).ToList()
     End Function
 
-    ''' <summary>Button2 of the import form as the user runs it: Yes, then the file typed in the Open
-    ''' dialog.</summary>
-    Private Shared Function Importa(f As Form, xml As String) As List(Of String)
-        CType(f.GetType().GetField("_CommonDialog1Open", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), FileDialog).InitialDirectory = Path.GetDirectoryName(xml)
-        Dim apri As New Timer With {.Interval = 1000}
-        AddHandler apri.Tick, Sub()
-                                  For Each d As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                      If d.Modal AndAlso d.AcceptButton IsNot Nothing AndAlso d.GetType().Name <> "MessageBoxForm" Then
-                                          For Each c In Tutti(d).Where(Function(x) x.Text = "*.xml")
-                                              c.Text = xml
-                                          Next
-                                          d.AcceptButton.PerformClick()
-                                      End If
-                                  Next
-                              End Sub
-        apri.Start()
-        Try
-            Return Azienda.ModaliChiuse(Sub() Azienda.Controllo(Of Button)(f, "Button2").PerformClick(), DialogResult.Yes)
-        Finally
-            apri.Dispose()
-        End Try
-    End Function
-
-    Private Shared Iterator Function Tutti(c As Control) As IEnumerable(Of Control)
-        For Each x As Control In c.Controls
-            Yield x
-            For Each y In Tutti(x)
-                Yield y
-            Next
-        Next
-    End Function
-
     ''' <summary>The purchase invoice FT.16 of 15/03/2024 of the supplier: water at 22% and books at
     ''' 10% (its VAT summary lists the 10% rate first), with a 4% withholding of payment reason A.
     ''' The staging rows keep the invoice's number, the withholding's rate and reason, and each line
@@ -109,7 +77,7 @@ Public Class SvisteIssue68bTests
             "</DatiRiepilogo>", "</DatiBeniServizi>", "<DatiPagamento>", "<CondizioniPagamento>TP02</CondizioniPagamento>",
             "<DettaglioPagamento>", "<ModalitaPagamento>MP05</ModalitaPagamento>", "<DataScadenzaPagamento>2024-04-14</DataScadenzaPagamento>",
             "<ImportoPagamento>226.00</ImportoPagamento>", "</DettaglioPagamento>", "</DatiPagamento>", "</FatturaElettronicaBody>", "</p:FatturaElettronica>"})
-        Dim messaggi = Importa(f, xml)
+        Dim messaggi = SvisteSyvabexTests.Importa(f, xml)
         Dim temp = "FE_Temp" & CStr(Azienda.Campo("ApriDbSede", "NomePc"))
         Dim testa = Azienda.Sql(Ditta.Db, "SELECT Numero, AlRitFisc, CausaleRF FROM " & temp & " WHERE ID = 1")
         Assert.True(testa.Rows.Count = 1, String.Join(" | ", messaggi))

@@ -68,31 +68,8 @@ Public Class SvisteIssue68cTests
         Azienda.ModaliChiuse(Sub() Azienda.Chiama("TreatForms", "LoadForm", "ImportaFEIVA_VEN", True))
         Dim f = Azienda.Maschera("ImportaFEIVA_VEN")
         Dim xml = Fattura()
-        CType(f.GetType().GetField("_CommonDialog1Open", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), FileDialog).InitialDirectory = Path.GetDirectoryName(xml)
-        Using apri As New Timer With {.Interval = 1000}
-            AddHandler apri.Tick, Sub()
-                                      For Each d As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                          If d.Modal AndAlso d.AcceptButton IsNot Nothing AndAlso d.GetType().Name <> "MessageBoxForm" Then
-                                              For Each c In Tutti(d).Where(Function(x) x.Text = "*.xml")
-                                                  c.Text = xml
-                                              Next
-                                              d.AcceptButton.PerformClick()
-                                          End If
-                                      Next
-                                  End Sub
-            apri.Start()
-            Azienda.ModaliChiuse(Sub() Azienda.Controllo(Of Button)(f, "Button2").PerformClick(), DialogResult.Yes)
-        End Using
+        SvisteSyvabexTests.Importa(f, xml)
         Return f
-    End Function
-
-    Private Shared Iterator Function Tutti(c As Control) As IEnumerable(Of Control)
-        For Each x As Control In c.Controls
-            Yield x
-            For Each y In Tutti(x)
-                Yield y
-            Next
-        Next
     End Function
 
     Private Function Riga(id As Integer) As DataRow

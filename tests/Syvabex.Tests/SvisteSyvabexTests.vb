@@ -56,7 +56,7 @@ Public Class SvisteSyvabexTests
 
     ''' <summary>Button2 of the import form as the user runs it: Yes, then the file typed in the Open
     ''' dialog.</summary>
-    Private Shared Function Importa(f As Form, xml As String) As List(Of String)
+    Friend Shared Function Importa(f As Form, xml As String) As List(Of String)
         CType(f.GetType().GetField("_CommonDialog1Open", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), FileDialog).InitialDirectory = Path.GetDirectoryName(xml)
         Dim apri As New Timer With {.Interval = 1000}
         AddHandler apri.Tick, Sub()
