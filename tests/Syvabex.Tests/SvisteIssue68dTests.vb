@@ -24,10 +24,10 @@ Public Class SvisteIssue68dTests
 
     ''' <summary>The company's backup restored as this computer's synchro database and opened as
     ''' ImportaParziale opens it, this computer being head office <paramref name="globale"/>.</summary>
-    Private Function Synchro(globale As Double) As String
+    Friend Shared Function Synchro(db As String, globale As Double) As String
         Dim sy = "CogeDatiSynchro" & CStr(Azienda.Campo("ApriDbSede", "NomePc"))
-        Dim bak = "C:\coge\Backup\" & Ditta.Db & ".bak"
-        Azienda.Sql("master", "BACKUP DATABASE [" & Ditta.Db & "] TO DISK = N'" & bak & "'")
+        Dim bak = "C:\coge\Backup\" & db & ".bak"
+        Azienda.Sql("master", "BACKUP DATABASE [" & db & "] TO DISK = N'" & bak & "'")
         Azienda.Sql("master", "RESTORE DATABASE [" & sy & "] FROM DISK = N'" & bak & "' WITH REPLACE")
         Azienda.Campo("Variabili", "StringaSynchro") = Azienda.Campo("ApriDbSede", "ConnServer") & "Database=" & sy & ";"
         Dim cnSynchro = Azienda.Campo("ModuliUniversali", "cn_Synchro")
@@ -43,7 +43,7 @@ Public Class SvisteIssue68dTests
     <Fact>
     Public Sub UnAreaConDueSediLeTieneEntrambe()
         Azienda.Sql(Ditta.Db, "delete from AreeGeograficheSede where IdAreaGeo = 7")
-        Dim sy = Synchro(2.0)
+        Dim sy = Synchro(Ditta.Db, 2.0)
         Azienda.Sql(sy, "insert into AreeGeograficheSede (IdAreaGeo, IdSede) values (7, 2), (7, 3)")
         Azienda.ModaliChiuse(Sub() Azienda.Chiama("ImportaInHq1", "Import_AreeGeograficheSede", Ditta.Db, sy))
         Dim r = Azienda.Sql(Ditta.Db, "select IdSede from AreeGeograficheSede where IdAreaGeo = 7 order by IdSede")
@@ -56,7 +56,7 @@ Public Class SvisteIssue68dTests
     Public Sub LeTasseDiUnaBustaRestanoDistinte()
         Azienda.Sql(Ditta.Db, "delete from bustetesta where IdBusta = 501")
         Azienda.Sql(Ditta.Db, "insert into bustetesta (IdBusta, DataBusta, IdSede) values (501, @p0, 2)", New Date(2024, 5, 31))
-        Dim sy = Synchro(1.0)
+        Dim sy = Synchro(Ditta.Db, 1.0)
         Azienda.Sql(sy, "insert into BustePagaIrpef (idbusta, idConto, ImportoDare, Comodoautonumbersede, idsedelocale) values (501, 400, 10, 1002, 2), (501, 410, 20, 2002, 2)")
         Azienda.ModaliChiuse(Sub() Azienda.Chiama("ImportaInHq1", "Import_BustePagaIrpef", Ditta.Db, sy, 2.0))
         Dim r = Azienda.Sql(Ditta.Db, "select idConto, ImportoDare from BustePagaIrpef where idbusta = 501 order by idConto")
@@ -69,7 +69,7 @@ Public Class SvisteIssue68dTests
     Public Sub LaBancaPrendeIlCinNuovo()
         Azienda.Sql(Ditta.Db, "delete from banche where IDConto = 100")
         Azienda.Sql(Ditta.Db, "insert into banche (IDConto, IDSede, Banca, CIN, ComodoAutoNumberSede, idSedeLocale) values (100, 2, @p0, 'A', 100, 2)", "Banca Nairobi")
-        Dim sy = Synchro(2.0)
+        Dim sy = Synchro(Ditta.Db, 2.0)
         Azienda.Sql(sy, "update banche set CIN = 'B' where IDConto = 100")
         Azienda.ModaliChiuse(Sub() Azienda.Chiama("ImportaInHq1", "Import_banche", Ditta.Db, sy))
         Assert.Equal("B", CStr(Azienda.Sql(Ditta.Db, "select CIN from banche where IDConto = 100").Rows(0)(0)))

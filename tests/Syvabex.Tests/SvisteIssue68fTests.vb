@@ -19,22 +19,6 @@ Public Class SvisteIssue68fTests
         Azienda.ChiudiForm()
     End Sub
 
-    ''' <summary>The company's backup restored as this computer's synchro database, opened as
-    ''' ImportaParziale opens it, with this computer as office 2 importing from it.</summary>
-    Private Function Synchro() As String
-        Dim sy = "CogeDatiSynchro" & CStr(Azienda.Campo("ApriDbSede", "NomePc"))
-        Dim bak = "C:\coge\Backup\" & Ditta.Db & ".bak"
-        Azienda.Sql("master", "BACKUP DATABASE [" & Ditta.Db & "] TO DISK = N'" & bak & "'")
-        Azienda.Sql("master", "RESTORE DATABASE [" & sy & "] FROM DISK = N'" & bak & "' WITH REPLACE")
-        Azienda.Campo("Variabili", "StringaSynchro") = Azienda.Campo("ApriDbSede", "ConnServer") & "Database=" & sy & ";"
-        Dim cnSynchro = Azienda.Campo("ModuliUniversali", "cn_Synchro")
-        If CInt(CallByName(cnSynchro, "State", CallType.Get)) <> 0 Then CallByName(cnSynchro, "Close", CallType.Method)
-        CallByName(cnSynchro, "Open", CallType.Method, Azienda.Campo("Variabili", "StringaSynchro"))
-        Azienda.Campo("VariabiliComuni", "Id_sede") = 2.0
-        Azienda.Campo("Identificasede", "Id_SedeGlobale") = 2.0
-        Return sy
-    End Function
-
     Private Shared Sub ChiudiSynchro()
         Dim cnSynchro = Azienda.Campo("ModuliUniversali", "cn_Synchro")
         If CInt(CallByName(cnSynchro, "State", CallType.Get)) <> 0 Then CallByName(cnSynchro, "Close", CallType.Method)
@@ -45,7 +29,7 @@ Public Class SvisteIssue68fTests
     <Fact>
     Public Sub LaRitenutaImportataDueVolteNonSiRaddoppia()
         Azienda.Sql(Ditta.Db, "insert into PercipientiTesta (IDContatto, ComodoAutoNumberSede, idSedeLocale) values (5, 7001, 2)")
-        Dim sy = Synchro()
+        Dim sy = SvisteIssue68dTests.Synchro(Ditta.Db, 2.0)
         Azienda.Sql(sy, "insert into PercipientiIrpef (idPercipienti, idConto, ImportoDare, ImportoAvere, idSede, ComodoautonumberSede, IdSedeLocale) values (1, 400, 50, 0, 2, 7001, 2)")
         For volta = 1 To 2
             Azienda.ModaliChiuse(Sub() Azienda.Chiama("ImportaInHq1", "Import_PercipientiIrpef", Ditta.Db, sy))
@@ -59,7 +43,7 @@ Public Class SvisteIssue68fTests
     <Fact>
     Public Sub IlBloccoDelReportDellaSedeArrivaInSede()
         Azienda.Sql(Ditta.Db, "insert into partitadoppia (NumeroTransazione, IdSede, DataTransazione, DataReport, IdConto, IdProgetto, IdProgettoRendiconto, EuroDepositi, EuroPrelievi, ComodoAutoNumberSede, idSedeLocale, ReportLocked, IsoValuta) values (90, 2, @p0, @p0, 400, 10000002, 10000002, 100, 0, 8001, 2, 0, 'EUR')", New Date(2024, 5, 10))
-        Dim sy = Synchro()
+        Dim sy = SvisteIssue68dTests.Synchro(Ditta.Db, 2.0)
         Azienda.Sql(sy, "update partitadoppia set ReportLocked = 1, IsoValuta = 'KES' where ComodoAutoNumberSede = 8001")
         Azienda.ModaliChiuse(Sub() Azienda.Chiama("ImportaInHq1", "AggiornaLggReportLocked", 10000002.0, New Date(2024, 5, 1), New Date(2024, 5, 31), Ditta.Db, sy))
         Dim r = Azienda.Sql(Ditta.Db, "select ReportLocked, IsoValuta from partitadoppia where ComodoAutoNumberSede = 8001")
@@ -74,7 +58,7 @@ Public Class SvisteIssue68fTests
     <Fact>
     Public Sub IlMeseDellUltimaRegistrazioneSiSostituisce()
         Azienda.Sql(Ditta.Db, "insert into partitadoppia (NumeroTransazione, IdSede, DataTransazione, DataReport, IdConto, IdProgetto, IdProgettoRendiconto, EuroDepositi, EuroPrelievi, ComodoAutoNumberSede, idSedeLocale) values (95, 2, @p0, @p0, 400, 10000002, 10000002, 30, 0, 8002, 2)", New Date(2024, 5, 20))
-        Dim sy = Synchro()
+        Dim sy = SvisteIssue68dTests.Synchro(Ditta.Db, 2.0)
         Azienda.Campo("Identificasede", "Id_SedeGlobale") = 1.0
         Azienda.Campo("ImportaInHq1", "arrInd") = New Double() {2}
         Azienda.Campo("ImportaInHq1", "NumInd") = 0.0
