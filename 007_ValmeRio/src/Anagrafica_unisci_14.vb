@@ -179,8 +179,10 @@ NEXTI:
 
 
 				sql = "delete from contatti where idcontatto = " & ArrC(i)
-				' An entry is deleted only if Partitadoppia references it neither by badge nor by
-				' id. Referenced entries survive here and are closed at the end instead.
+				' An entry is deleted only if its mapping to the target was recorded and Partitadoppia
+				' references it neither by badge nor by id. Referenced entries survive here and are
+				' closed at the end instead.
+				sql = sql & vbCrLf & "AND EXISTS (SELECT IdCancella " & " From ContattiRaggruppa Where IdCancella=Contatti.IdContatto AND IdNuovo=" & C_fornitore & ")"
 				sql = sql & vbCrLf & "AND NOT EXISTS (SELECT Badge " & " From Partitadoppia Where Badge=Contatti.Badge)"
 				sql = sql & vbCrLf & "AND NOT EXISTS (SELECT IdContatto " & " From Partitadoppia Where IdContatto=Contatti.IdContatto)"
 				EseguiSqlComm(sql)
@@ -321,6 +323,7 @@ Errori:
 			MsgBox(S_InfoCtrlD_Del)
 		End If
 		If eventArgs.KeyCode = 88 And eventArgs.Control Then
+			If MsgBox(S_Ask_UnFlagtAll, CType(MsgBoxStyle.YesNo + MsgBoxStyle.Question, MsgBoxStyle)) = MsgBoxResult.No Then Exit Sub 'si azzera tutto
 			F = 0
 			ReDim ArrC(0)
 			sql = "Update contatti Set sel =0 "
@@ -328,7 +331,6 @@ Errori:
 			Ridimensiona()
 		End If
 		If eventArgs.Control And eventArgs.KeyCode = 88 Then 'Cancella tutte le selezionate
-			If MsgBox(S_Ask_UnFlagtAll, CType(MsgBoxStyle.YesNo + MsgBoxStyle.Question, MsgBoxStyle)) = MsgBoxResult.No Then Exit Sub 'si azzera tutto
 			sql = "UPDATE Contatti Set Sel = 0"
 			EseguiSqlComm(sql)
 			Ridimensiona()
@@ -515,7 +517,7 @@ Errori:
 		sql = sql & vbCrLf & " ,IdNuovo  "
 		cn.Execute(sql)
 
-		sql = "DELETE * FROM ContattiRaggruppa "
+		sql = "DELETE FROM ContattiRaggruppa "
 		sql = sql & vbCrLf & " WHERE (SELECT COUNT(idCancella) AS Expr1 FROM  ContattiRaggruppa AS C  WHERE (idCancella = ContattiRaggruppa.idCancella)) > 1 "
 		cn.Execute(sql)
 
@@ -670,6 +672,7 @@ Errori:
 	Private Sub DataGrid1_CellMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles DataGrid1.CellMouseClick
 		On Error Resume Next
 		If IsNt(DataGrid1.Rows.Count) = True Then Exit Sub
+		If e.RowIndex < 0 Then Exit Sub
 		' Rows without an idContatto cannot be ticked.
 		If IsNt(DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("idContatto").Value) = True Then Exit Sub
 
