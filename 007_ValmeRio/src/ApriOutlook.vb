@@ -15,7 +15,7 @@ Module ApriOutlook
         Dim strMailTo As String
         Dim lRet As Integer
         'Build the text string
-        strMailTo = "mailto:" & sTo
+        strMailTo = ""
         If Not IsNt(sCc) Then
             strMailTo = strMailTo & "&cc=" & sCc
         End If
@@ -35,8 +35,10 @@ Module ApriOutlook
         If IsNt(NomeAttach) = False Then
             strMailTo = strMailTo & "&Attachement=" & NomeAttach
         End If
+        strMailTo = "mailto:" & sTo & IIf(strMailTo = "", "", "?" & Mid(strMailTo, 2))
         'Open Mail
         lRet = ShellExecute(hWnd, "open", strMailTo, vbNullString, vbNullString, 2)
+        SendEmail = (lRet > 32)
         Exit Function
 ErrorHandler:
         MsgBox(Err.Description)
