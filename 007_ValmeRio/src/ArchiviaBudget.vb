@@ -36,8 +36,8 @@ L0:
         Dim sSql As String
 
 
-        ' Until the first project reaches Prossimo, an error shows its message and execution
-        ' resumes at the next statement, so one failing statement does not stop the loop.
+        ' For every project, an error shows its message and execution resumes at the next
+        ' statement, so one failing statement does not stop the loop.
         On Error GoTo L0
         TblInput = "select * from progetti order by titolobreve"
         rrcd2.Open(Source:=TblInput, ActiveConnection:=cn, CursorType:=ADODB.CursorTypeEnum.adOpenKeyset, LockType:=ADODB.LockTypeEnum.adLockPessimistic, Options:=-1)
@@ -211,9 +211,8 @@ L0:
             EseguiSqlComm(sSql)
 
 Prossimo:
-            ' This replaces the L0 handler. From here on, errors in this project and in all later
-            ' ones are skipped silently, with no message.
-            On Error Resume Next
+            ' The L0 handler stays active, so errors in later projects also show their message.
+            On Error GoTo L0
             rrcd2.MoveNext()
 
         Loop
