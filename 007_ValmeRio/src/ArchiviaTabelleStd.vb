@@ -76,8 +76,11 @@ Module ArchiviaTabelleStd
         Exit Sub
 
 L0:
-        ' Every error is skipped silently, and execution continues with the next statement.
-        Resume Next
+        ' The error is passed on to the caller after the recordset is closed and the progress bar hidden.
+        Dim ex As Exception = Err.GetException()
+        If rrcd0.State <> ADODB.ObjectStateEnum.adStateClosed Then Close_rrcd()
+        Avvio_contabilita.ProgressBar1.Visible = False
+        Throw ex
 
     End Sub
 End Module
