@@ -229,14 +229,14 @@ Partial Friend Class Avvia_Bilanci
         GetExcel(NomeFolderTemp & "\Flows.xlsx")
 
         On Error GoTo L0
-L0:
         NomeContabilità = "Partitadoppia"
         rrcd1.Open(NomeContabilità, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
-        ' From here to the end of the method, On Error Resume Next is in force, so any error in
-        ' the export, formatting or saving steps is skipped and execution continues with the next
-        ' line.
-        On Error Resume Next
-        rrcd1.Close()
+L0:
+        ' From here to the end of the method, any error in the export, formatting or saving steps
+        ' stops the export and is reported to the user.
+        On Error GoTo -1
+        On Error GoTo ErrFlussi
+        If rrcd1.State = ObjectStateEnum.adStateOpen Then rrcd1.Close()
 
 
         Label5.Visible = True
@@ -303,6 +303,10 @@ L0:
         DetProj = False
         ConField = False
         Exit Sub
+ErrFlussi:
+        Label5.Visible = False
+        Cursor = Cursors.Default
+        MsgBox(Err.Description)
     End Sub
 
     Private Sub DataFine_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DataFine.Enter
@@ -351,9 +355,9 @@ L0:
             If Not valida Then Exit Sub
             DataInizio.Text = Val_Data
 
-            ' The views are rebuilt only when both dates are filled, using the start date just
-            ' formatted.
-            If Not IsNothing.IsNt(DataFine.Text) And Not IsNothing.IsNt(DataInizio.Text) Then
+            ' The views are rebuilt only when both dates are filled and the end date is valid,
+            ' using the start date just formatted.
+            If Not IsNothing.IsNt(DataFine.Text) And IsDate(DataFine.Text) And Not IsNothing.IsNt(DataInizio.Text) Then
                 VediSpesoLoco(CDate(DataInizio.Text), CDate(DataFine.Text))
                 VediOneriPagatiLoco(CDate(DataInizio.Text), CDate(DataFine.Text))
                 VediFornitoriPagatiLoco(CDate(DataInizio.Text), CDate(DataFine.Text))
