@@ -187,62 +187,64 @@ Partial Friend Class Avvia_Bilanci
         Colonna = Colonna + 1
         MyXl.Application.Cells(i, Colonna).Value = ""
         Colonna = Colonna + 1
+        MyXl.Application.Cells(i, Colonna).Value = ""
+        Colonna = Colonna + 1
         ' Totals are written as formulas, so they recalculate if a project row is edited in the
         ' saved workbook.
-        MyXl.Application.Cells(i, Colonna).Value = "=SOMMA(E5:E" & i - 1 & ")"
+        MyXl.Application.Cells(i, Colonna).Value = "=SUM(E5:E" & i - 1 & ")"
         Colonna = Colonna + 1
-        MyXl.Application.Cells(i, Colonna).Value = "=SOMMA(F5:F" & i - 1 & ")"
+        MyXl.Application.Cells(i, Colonna).Value = "=SUM(F5:F" & i - 1 & ")"
         Colonna = Colonna + 1
-        MyXl.Application.Cells(i, Colonna).Value = "=SOMMA(G5:G" & i - 1 & ")"
+        MyXl.Application.Cells(i, Colonna).Value = "=SUM(G5:G" & i - 1 & ")"
         Colonna = Colonna + 1
-        MyXl.Application.Cells(i, Colonna).Value = "=SOMMA(H5:H" & i - 3 & ")"
+        MyXl.Application.Cells(i, Colonna).Value = "=SUM(H5:H" & i - 1 & ")"
         Colonna = Colonna + 1
-        MyXl.Application.Cells(i, Colonna).Value = "=SOMMA(I5:I" & i - 1 & ")"
+        MyXl.Application.Cells(i, Colonna).Value = "=SUM(I5:I" & i - 1 & ")"
         Colonna = Colonna + 1
-        MyXl.Application.Cells(i, Colonna).Value = "=SOMMA(J5:J" & i - 3 & ")"
+        MyXl.Application.Cells(i, Colonna).Value = "=SUM(J5:J" & i - 1 & ")"
         Colonna = Colonna + 1
-        MyXl.Application.Cells(i, Colonna).Value = "=SOMMA(K5:K" & i - 1 & ")"
+        MyXl.Application.Cells(i, Colonna).Value = "=SUM(K5:K" & i - 1 & ")"
         MyXl.Application.Cells(i, Colonna).Select()
         Colonna = Colonna + 1
-        MyXl.Application.Cells(i, Colonna).Value = "=SOMMA(L5:L" & i - 1 & ")"
+        MyXl.Application.Cells(i, Colonna).Value = "=SUM(L5:L" & i - 1 & ")"
         MyXl.Application.Cells(i, Colonna).Select()
         Colonna = Colonna + 1
-        MyXl.Application.Cells(i, Colonna).Value = "=SOMMA(M5:M" & i - 1 & ")"
+        MyXl.Application.Cells(i, Colonna).Value = "=SUM(M5:M" & i - 1 & ")"
         MyXl.Application.Cells(i, Colonna).Select()
         Colonna = Colonna + 1
-        MyXl.Application.Cells(i, Colonna).Value = "=SOMMA(N5:N" & i - 1 & ")"
+        MyXl.Application.Cells(i, Colonna).Value = "=SUM(N5:N" & i - 1 & ")"
         MyXl.Application.Cells(i, Colonna).Select()
         Colonna = Colonna + 1
-        MyXl.Application.Cells(i, Colonna).Value = "=SOMMA(O5:O" & i - 1 & ")"
+        MyXl.Application.Cells(i, Colonna).Value = "=SUM(O5:O" & i - 1 & ")"
         MyXl.Application.Cells(i, Colonna).Select()
         Colonna = Colonna + 1
-        MyXl.Application.Cells(i, Colonna).Value = "=SOMMA(P5:P" & i - 1 & ")"
+        MyXl.Application.Cells(i, Colonna).Value = "=SUM(P5:P" & i - 1 & ")"
         MyXl.Application.Cells(i, Colonna).Select()
         Colonna = Colonna + 1
-        MyXl.Application.Cells(i, Colonna).Value = "=SOMMA(Q5:Q" & i - 1 & ")"
+        MyXl.Application.Cells(i, Colonna).Value = "=SUM(Q5:Q" & i - 1 & ")"
         MyXl.Application.Cells(i, Colonna).Select()
         Colonna = Colonna + 1
-        MyXl.Application.Cells(i, Colonna).Value = "=SOMMA(R5:R" & i - 1 & ")"
+        MyXl.Application.Cells(i, Colonna).Value = "=SUM(R5:R" & i - 1 & ")"
         MyXl.Application.Cells(i, Colonna).Select()
         Colonna = Colonna + 1
-        MyXl.Application.Cells(i, Colonna).Value = "=SOMMA(S5:S" & i - 1 & ")"
+        MyXl.Application.Cells(i, Colonna).Value = "=SUM(S5:S" & i - 1 & ")"
         MyXl.Application.Cells(i, Colonna).Select()
         Colonna = Colonna + 1
-        MyXl.Application.Cells(i, Colonna).Value = "=SOMMA(T5:T" & i - 1 & ")"
+        MyXl.Application.Cells(i, Colonna).Value = "=SUM(T5:T" & i - 1 & ")"
         MyXl.Application.Cells(i, Colonna).Select()
         Colonna = Colonna + 1
-        MyXl.Application.Cells(i, Colonna).Value = "=SOMMA(U5:U" & i - 1 & ")"
+        MyXl.Application.Cells(i, Colonna).Value = "=SUM(U5:U" & i - 1 & ")"
         MyXl.Application.Cells(i, Colonna).Select()
         Colonna = Colonna + 1
-        MyXl.Application.Cells(i, Colonna).Value = "=SOMMA(V5:V" & i - 1 & ")"
+        MyXl.Application.Cells(i, Colonna).Value = "=SUM(V5:V" & i - 1 & ")"
         MyXl.Application.Cells(i, Colonna).Select()
         Colonna = Colonna + 1
-        MyXl.Application.Cells(i, Colonna).Value = "=SOMMA(W5:W" & i - 1 & ")"
+        MyXl.Application.Cells(i, Colonna).Value = "=SUM(W5:W" & i - 1 & ")"
         MyXl.Application.Cells(i, Colonna).Select()
         Colonna = Colonna + 1
-        MyXl.Application.Cells(i, Colonna).Value = "=SOMMA(X5:X" & i - 1 & ")"
+        MyXl.Application.Cells(i, Colonna).Value = ""
         Colonna = Colonna + 1
-        MyXl.Application.Cells(i, Colonna).Value = "=SOMMA(Y5:Y" & i - 1 & ")"
+        MyXl.Application.Cells(i, Colonna).Value = ""
         MyXl.Application.Cells(i, Colonna).Select()
 
         MyXl.Application.Cells(1, 1).Select()
@@ -256,6 +258,6 @@ Partial Friend Class Avvia_Bilanci
         SalvaXls(s)
         Exit Sub
 errori:
-        Resume Next
+        MsgBox(Err.Description)
     End Sub
 End Class
