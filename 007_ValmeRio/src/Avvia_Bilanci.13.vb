@@ -199,47 +199,47 @@ Partial Class Avvia_Bilanci
         myCol = CShort(myCol + 1)
         ' With 10 projects, the data fills rows 5 to 14, the total sits in row 17 and the range is
         ' E5:E16.
-        MyXl.Application.Cells(myFcell, myCol).Value = "=SOMMA(E5:E" & myFcell - 1 & ")"
+        MyXl.Application.Cells(myFcell, myCol).Value = "=SUM(E5:E" & myFcell - 1 & ")"
         myCol = CShort(myCol + 1)
-        MyXl.Application.Cells(myFcell, myCol).Value = "=SOMMA(F5:F" & myFcell - 1 & ")"
+        MyXl.Application.Cells(myFcell, myCol).Value = "=SUM(F5:F" & myFcell - 1 & ")"
         myCol = CShort(myCol + 1)
-        MyXl.Application.Cells(myFcell, myCol).Value = "=SOMMA(G5:G" & myFcell - 1 & ")"
+        MyXl.Application.Cells(myFcell, myCol).Value = "=SUM(G5:G" & myFcell - 1 & ")"
         myCol = CShort(myCol + 1)
-        MyXl.Application.Cells(myFcell, myCol).Value = "=AVERAGE(H5:H" & myFcell - 1 & ")"
+        MyXl.Application.Cells(myFcell, myCol).Value = "=SUM(H5:H" & myFcell - 1 & ")"
         myCol = CShort(myCol + 1)
-        MyXl.Application.Cells(myFcell, myCol).Value = "=SOMMA(I5:I" & myFcell - 1 & ")"
+        MyXl.Application.Cells(myFcell, myCol).Value = "=AVERAGE(I5:I" & myFcell - 1 & ")"
         myCol = CShort(myCol + 1)
-        MyXl.Application.Cells(myFcell, myCol).Value = "=AVERAGE(J5:J" & myFcell - 1 & ")"
+        MyXl.Application.Cells(myFcell, myCol).Value = "=SUM(J5:J" & myFcell - 1 & ")"
         myCol = CShort(myCol + 1)
-        MyXl.Application.Cells(myFcell, myCol).Value = "=SOMMA(K5:K" & myFcell - 1 & ")"
+        MyXl.Application.Cells(myFcell, myCol).Value = "=SUM(K5:K" & myFcell - 1 & ")"
         myCol = CShort(myCol + 1)
-        MyXl.Application.Cells(myFcell, myCol).Value = "=SOMMA(L5:L" & myFcell - 1 & ")"
+        MyXl.Application.Cells(myFcell, myCol).Value = "=SUM(L5:L" & myFcell - 1 & ")"
         myCol = CShort(myCol + 1)
-        MyXl.Application.Cells(myFcell, myCol).Value = "=SOMMA(M5:M" & myFcell - 1 & ")"
+        MyXl.Application.Cells(myFcell, myCol).Value = "=SUM(M5:M" & myFcell - 1 & ")"
         myCol = CShort(myCol + 1)
-        MyXl.Application.Cells(myFcell, myCol).Value = "=SOMMA(N5:N" & myFcell - 1 & ")"
+        MyXl.Application.Cells(myFcell, myCol).Value = "=SUM(N5:N" & myFcell - 1 & ")"
         myCol = CShort(myCol + 1)
-        MyXl.Application.Cells(myFcell, myCol).Value = "=SOMMA(O5:O" & myFcell - 1 & ")"
+        MyXl.Application.Cells(myFcell, myCol).Value = "=SUM(O5:O" & myFcell - 1 & ")"
         myCol = CShort(myCol + 1)
-        MyXl.Application.Cells(myFcell, myCol).Value = "=SOMMA(P5:P" & myFcell - 1 & ")"
+        MyXl.Application.Cells(myFcell, myCol).Value = "=SUM(P5:P" & myFcell - 1 & ")"
         myCol = CShort(myCol + 1)
-        MyXl.Application.Cells(myFcell, myCol).Value = "=SOMMA(Q5:Q" & myFcell - 1 & ")"
+        MyXl.Application.Cells(myFcell, myCol).Value = "=SUM(Q5:Q" & myFcell - 1 & ")"
         myCol = CShort(myCol + 1)
-        MyXl.Application.Cells(myFcell, myCol).Value = "=AVERAGE(R5:R" & myFcell - 1 & ")"
+        MyXl.Application.Cells(myFcell, myCol).Value = "=SUM(R5:R" & myFcell - 1 & ")"
         myCol = CShort(myCol + 1)
-        MyXl.Application.Cells(myFcell, myCol).Value = "=SOMMA(S5:S" & myFcell - 1 & ")"
+        MyXl.Application.Cells(myFcell, myCol).Value = "=SUM(S5:S" & myFcell - 1 & ")"
         myCol = CShort(myCol + 1)
-        MyXl.Application.Cells(myFcell, myCol).Value = "=SOMMA(T5:T" & myFcell - 1 & ")"
+        MyXl.Application.Cells(myFcell, myCol).Value = "=SUM(T5:T" & myFcell - 1 & ")"
         myCol = CShort(myCol + 1)
-        MyXl.Application.Cells(myFcell, myCol).Value = "=SOMMA(U5:U" & myFcell - 1 & ")"
+        MyXl.Application.Cells(myFcell, myCol).Value = "=SUM(U5:U" & myFcell - 1 & ")"
         myCol = CShort(myCol + 1)
-        MyXl.Application.Cells(myFcell, myCol).Value = "=SOMMA(V5:V" & myFcell - 1 & ")"
+        MyXl.Application.Cells(myFcell, myCol).Value = "=SUM(V5:V" & myFcell - 1 & ")"
         myCol = CShort(myCol + 1)
-        MyXl.Application.Cells(myFcell, myCol).Value = "=SOMMA(W5:W" & myFcell - 1 & ")"
+        MyXl.Application.Cells(myFcell, myCol).Value = "=SUM(W5:W" & myFcell - 1 & ")"
         myCol = CShort(myCol + 1)
-        MyXl.Application.Cells(myFcell, myCol).Value = "=SOMMA(X5:X" & myFcell - 1 & ")"
+        MyXl.Application.Cells(myFcell, myCol).Value = "=SUM(X5:X" & myFcell - 1 & ")"
         myCol = CShort(myCol + 1)
-        MyXl.Application.Cells(myFcell, myCol).Value = "=SOMMA(Y5:Y" & myFcell - 1 & ")"
+        MyXl.Application.Cells(myFcell, myCol).Value = "=SUM(Y5:Y" & myFcell - 1 & ")"
 
         Done = myFcell
 
