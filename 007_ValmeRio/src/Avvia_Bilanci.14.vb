@@ -99,9 +99,9 @@ Partial Friend Class Avvia_Bilanci
         Sql = Sql & vbCrLf & " and ABO.idAreaBil >3"
         Sql = Sql & vbCrLf & " ))  "
         If Not IsNt(C_Sede) Then
-            Sql = Sql & vbCrLf & ", " & C_Sede & " as idSedeCompetenza"
+            Sql = Sql & vbCrLf & " and (P.idsedecompetenza =  " & C_Sede & ")"
         ElseIf Not IsNt(C_Coord) Then
-            Sql = Sql & vbCrLf & ", " & C_Coord & " as idSedeCompetenza"
+            Sql = Sql & vbCrLf & " and (P.idsedecompetenza =  " & C_Coord & ")"
         End If
 
 
