@@ -217,9 +217,9 @@ Partial Class Avvia_Bilanci
         ' The four SELECTs must keep the same number, order and types of columns. The optional
         ' columns idSedeCompetenza, Donor and IdStato are added under identical conditions in
         ' every branch for that reason, so a change to one branch's column list must be repeated
-        ' in all four. UNION, not UNION ALL, also merges identical rows: two branches producing
-        ' the same grouping and the same Saldo give one row in the view.
-        strsql = strsql & vbNewLine & " UNION  SELECT "
+        ' in all four. UNION ALL keeps identical rows: two branches producing the same grouping
+        ' and the same Saldo give two rows in the view.
+        strsql = strsql & vbNewLine & " UNION ALL SELECT "
         strsql = strsql & vbNewLine & "'" & Replace(IsoValuta, "'", "''") & "' as IsoValuta , "
         strsql = strsql & vbNewLine & "'" & DataIni & "' as Inizio , "
         strsql = strsql & vbNewLine & "'" & DataFin & "' as Fine , "
@@ -368,7 +368,7 @@ Partial Class Avvia_Bilanci
         strsql = strsql & vbNewLine & " gruppicoge.Sottogruppi, "
         strsql = strsql & vbNewLine & " gruppicoge.budgetitem , "
         strsql = strsql & vbNewLine & " gruppicoge.Dettagli "
-        strsql = strsql & vbNewLine & " UNION  SELECT "
+        strsql = strsql & vbNewLine & " UNION ALL SELECT "
         strsql = strsql & vbNewLine & "'" & Replace(IsoValuta, "'", "''") & "' as IsoValuta , "
         strsql = strsql & vbNewLine & "'" & DataIni & "' as Inizio , "
         strsql = strsql & vbNewLine & "'" & DataFin & "' as Fine , "
@@ -513,7 +513,7 @@ Partial Class Avvia_Bilanci
         strsql = strsql & vbNewLine & " gruppicoge.Sottogruppi, "
         strsql = strsql & vbNewLine & " gruppicoge.budgetitem , "
         strsql = strsql & vbNewLine & " gruppicoge.Dettagli "
-        strsql = strsql & vbNewLine & " UNION  SELECT "
+        strsql = strsql & vbNewLine & " UNION ALL SELECT "
         strsql = strsql & vbNewLine & "'" & Replace(IsoValuta, "'", "''") & "' as IsoValuta , "
         strsql = strsql & vbNewLine & "'" & DataIni & "' as Inizio , "
         strsql = strsql & vbNewLine & "'" & DataFin & "' as Fine , "
@@ -667,18 +667,22 @@ Partial Class Avvia_Bilanci
         strsql = strsql & vbNewLine & " Progetti.titolobreve  "
         ' Closes the parenthesis opened after "as" in the CREATE VIEW.
         strsql = strsql & vbNewLine & " ) "
-        On Error GoTo errore
+        On Error GoTo erroreCrea
         cn.Execute(strsql)
+        On Error GoTo errore
         CollegaTabelleLinked.RefreshLinks()
         Exit Sub
+erroreCrea:
+        ' The create text is logged and the error is passed on to the caller.
+        SalvaInTxtComando(strsql)
+        Err.Raise(Err.Number, Err.Source, Err.Description)
 errore:
         ' strsql holds whatever was last assigned when the error happened. That is the drop text
-        ' for a failed drop, the full create text for a failed create, or a half-built statement
+        ' for a failed drop, the full create text for a failed refresh, or a half-built statement
         ' if a helper call fails during assembly.
         SalvaInTxtComando(strsql)
         ' Resume Next continues at the statement after the one that failed. A failure at the
-        ' create therefore still runs RefreshLinks and exits normally, and the caller gets no
-        ' error.
+        ' create is handled above and reaches the caller instead.
         Resume Next
     End Sub
 End Class
