@@ -514,10 +514,10 @@ Fl = "Create view EstrazioneBilancioProgetto as ("
         ' This closes the parenthesis opened after "as (" in the create statement.
         Fl = Fl & vbCrLf & " ) "
 
-' The L0 handler resumes at the next statement, so RefreshLinks still runs even if the create
-' command fails.
-On Error GoTo L0
-             EseguiSqlComm (Fl)
+' Errors from the create command are not trapped here, so they reach the caller and
+' RefreshLinks does not run when the create command fails.
+On Error GoTo 0
+             cn.Execute (Fl)
              CollegaTabelleLinked.RefreshLinks()
              Exit Sub
 
