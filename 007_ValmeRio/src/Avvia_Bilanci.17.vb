@@ -202,10 +202,10 @@ Partial Friend Class Avvia_Bilanci
         ' Groups whose deposits and withdrawals cancel out are dropped. The test is on the raw
         ' sum, before the cast to two decimals.
         Str = Str & vbCrLf & " Having Not Sum(eurodepositi - europrelievi) = 0"
-        ' UNION, not UNION ALL, so a row produced identically by two parts appears once. All three
+        ' UNION ALL, so a row produced identically by two parts appears once for each part. All three
         ' parts must emit the same columns in the same order, including the optional ones. The
         ' names come from this first part.
-        Str = Str & vbCrLf & " UNION " & " SELECT " ' L'UNION PER I PROGETTI DEGLI ONG
+        Str = Str & vbCrLf & " UNION ALL " & " SELECT " ' L'UNION PER I PROGETTI DEGLI ONG
         Str = Str & vbCrLf & "'" & Replace(IsoValuta, "'", "''") & "' as IsoValuta , "
         Str = Str & vbCrLf & "'" & DataIni & "' as Inizio , "
         Str = Str & vbCrLf & "'" & DataFin & "' as Fine , "
@@ -359,7 +359,7 @@ Partial Friend Class Avvia_Bilanci
 
         Str = Str & vbCrLf & " Having Not Sum(eurodepositi - europrelievi) = 0"
 
-        Str = Str & vbCrLf & " UNION " & " SELECT " ' L'UNION PER I PATRIMONIALI
+        Str = Str & vbCrLf & " UNION ALL " & " SELECT " ' L'UNION PER I PATRIMONIALI
         Str = Str & vbCrLf & "'" & Replace(IsoValuta, "'", "''") & "' as IsoValuta , "
         Str = Str & vbCrLf & "'" & DataIni & "' as Inizio , "
         Str = Str & vbCrLf & "'" & DataFin & "' as Fine , "
