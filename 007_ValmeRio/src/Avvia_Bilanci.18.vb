@@ -27,7 +27,7 @@ Partial Friend Class Avvia_Bilanci
 
         ' Any failing statement jumps to errGrandeLibro, and Resume Next continues with the
         ' following statement. If the drop fails because the view does not exist yet, the create
-        ' still runs. If the create fails, the routine still reaches RefreshLinks with no message.
+        ' still runs. If the create fails, a message is shown and RefreshLinks is not run.
         On Error GoTo errGrandeLibro
         Dim StringaSql As String
 
@@ -415,16 +415,6 @@ Partial Friend Class Avvia_Bilanci
         StringaSql = StringaSql & vbCrLf & " P.idsedecompetenza,"
         StringaSql = StringaSql & vbCrLf & " P.idsedeamm"
 
-        ' When an office or coordination is chosen, its id is added as an extra idSedeCompetenza
-        ' column in this part only.
-        If Not IsNt(C_Sede) Then
-            StringaSql = StringaSql & vbCrLf & ", " & C_Sede & " as idSedeCompetenza"
-        Else
-            If Not IsNt(C_Coord) Then
-                StringaSql = StringaSql & vbCrLf & ", " & C_Coord & " as idSedeCompetenza"
-            End If
-        End If
-
         If Not IsNt(C_Donor) Then StringaSql = StringaSql & vbCrLf & ", '" & Replace(C_Donor, "'", "''") & "' as Donor"
 
         If Not IsNt(C_Stato) Then
@@ -559,12 +549,15 @@ Partial Friend Class Avvia_Bilanci
         StringaSql = StringaSql & vbCrLf & " P.idsedeamm"
         ' This closes the parenthesis opened after "as" in the CREATE VIEW statement.
         StringaSql = StringaSql & vbCrLf & " ) "
-        On Error GoTo errGrandeLibro
-        EseguiSqlComm(StringaSql)
+        On Error GoTo errCreaVista
+        cn.Execute(StringaSql)
         RefreshLinks()
         Exit Sub
 errGrandeLibro:
         Resume Next
+errCreaVista:
+        MsgBox(Err.Description)
+        Exit Sub
     End Sub
 
 End Class
