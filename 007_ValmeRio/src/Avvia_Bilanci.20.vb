@@ -26,9 +26,10 @@ Partial Friend Class Avvia_Bilanci
             Exit Sub
         End If
 
-        ' Every error jumps to errore, whose Resume Next continues at the statement after the one
-        ' that failed. A failing drop, as when the view does not exist yet, does not stop the
-        ' create. A failing create is also passed over, and the links are still refreshed.
+        ' Until the create, every error jumps to errore, whose Resume Next continues at the statement
+        ' after the one that failed. A failing drop, as when the view does not exist yet, does not
+        ' stop the create. A failing create raises its error to the caller, and the links are not
+        ' refreshed.
         On Error GoTo errore
 
 
@@ -213,9 +214,9 @@ Partial Friend Class Avvia_Bilanci
         appoggioddd = appoggioddd & vbCrLf & " GruppiCogeRiclCee.Conto, GruppiCogeRiclCee.idCodice, "
         appoggioddd = appoggioddd & vbCrLf & " P.idprogettorendiconto"
 
-        ' UNION, not UNION ALL, keeps one copy of rows that are identical in every column, Saldo
+        ' UNION ALL keeps every row, even rows that are identical in every column, Saldo
         ' included.
-        appoggioddd = appoggioddd & vbCrLf & " UNION SELECT "
+        appoggioddd = appoggioddd & vbCrLf & " UNION ALL SELECT "
         appoggioddd = appoggioddd & vbCrLf & "'" & Replace(IsoValuta, "'", "''") & "' as IsoValuta , "
         appoggioddd = appoggioddd & vbCrLf & "'" & DataIni & "' as Inizio , "
         appoggioddd = appoggioddd & vbCrLf & "'" & DataFin & "' as Fine , "
@@ -365,7 +366,7 @@ Partial Friend Class Avvia_Bilanci
         appoggioddd = appoggioddd & vbCrLf & " GruppiCogeRiclCee.Conto, GruppiCogeRiclCee.idCodice, "
         appoggioddd = appoggioddd & vbCrLf & " P.idprogettorendiconto"
 
-        appoggioddd = appoggioddd & vbCrLf & " UNION  SELECT "
+        appoggioddd = appoggioddd & vbCrLf & " UNION ALL SELECT "
         appoggioddd = appoggioddd & vbCrLf & "'" & Replace(IsoValuta, "'", "''") & "' as IsoValuta , "
         appoggioddd = appoggioddd & vbCrLf & "'" & DataIni & "' as Inizio , "
         appoggioddd = appoggioddd & vbCrLf & "'" & DataFin & "' as Fine , "
@@ -536,11 +537,11 @@ Partial Friend Class Avvia_Bilanci
         ' Closes the parenthesis opened after "as" in the create statement.
         appoggioddd = appoggioddd & vbCrLf & " )"
 
-        On Error GoTo errore
+        On Error GoTo 0
 
-        EseguiSqlComm(appoggioddd)
-        ' Runs after the create so that linked tables pick up the view's current columns. Because
-        ' the handler resumes, it also runs when the create failed.
+        cn.Execute(appoggioddd)
+        ' Runs after the create so that linked tables pick up the view's current columns. It does
+        ' not run when the create failed.
         Call CollegaTabelleLinked.RefreshLinks()
 
         Exit Sub
