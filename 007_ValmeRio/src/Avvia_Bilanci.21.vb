@@ -17,8 +17,8 @@ Partial Friend Class Avvia_Bilanci
         If IsNt(IsoValuta) Then Exit Sub
 
         ' The drop fails whenever the view does not exist yet; Resume Next carries on with the
-        ' following statement, so the create still runs. Any later error is passed over the same
-        ' way, and a failed create leaves this workstation with no view.
+        ' following statement, so the create still runs. An error from the create is raised to
+        ' the caller.
         On Error GoTo L0
         ' Each workstation has its own view named after NomePc, so reports run on different
         ' machines do not replace one another's view.
@@ -239,9 +239,9 @@ Partial Friend Class Avvia_Bilanci
         ' Closes the parenthesis opened after "as".
         sql = sql & vbCrLf & " )"
 
-        ' Re-arms the same handler before the create runs.
-        On Error GoTo L0
-        EseguiSqlComm(sql)
+        ' Clears the handler before the create runs, so a failure reaches the caller.
+        On Error GoTo 0
+        cn.Execute(sql)
 
         Exit Sub
 L0:
