@@ -239,9 +239,9 @@ Partial Friend Class Avvia_Bilanci
 
         ' The three UNION branches must keep the same column count and order. Every optional
         ' column (Valuta, idValuta, idSedeCompetenza, Donor, IdStato and the literal IdAreaBil)
-        ' must be added under the same conditions in all three, or the create fails. Plain UNION
-        ' also merges rows that come out identical across branches.
-        St = St & vbCrLf & " UNION  SELECT "
+        ' must be added under the same conditions in all three, or the create fails. UNION ALL
+        ' keeps rows that come out identical across branches.
+        St = St & vbCrLf & " UNION ALL SELECT "
         St = St & vbCrLf & "'" & Replace(IsoValuta, "'", "''") & "' as IsoValuta , "
         St = St & vbCrLf & "'" & DataIni & "' as Inizio , "
         St = St & vbCrLf & "'" & DataFin & "' as Fine , "
@@ -414,7 +414,7 @@ Partial Friend Class Avvia_Bilanci
         End If
 
         On Error GoTo L0
-        St = St & vbCrLf & " UNION  SELECT "
+        St = St & vbCrLf & " UNION ALL SELECT "
         St = St & vbCrLf & "'" & Replace(IsoValuta, "'", "''") & "' as IsoValuta , "
         St = St & vbCrLf & "'" & DataIni & "' as Inizio , "
         St = St & vbCrLf & "'" & DataFin & "' as Fine , "
@@ -602,7 +602,7 @@ Partial Friend Class Avvia_Bilanci
         ' keep zero rows.
         St = St & vbCrLf & " HAVING  "
         St = St & vbCrLf & " ((Sum(Eurodepositi-EuroPrelievi) <>0) "
-        St = St & vbCrLf & " OR (Sum(Eurodepositi-EuroPrelievi) = NULL and NOT BExcl =1) "
+        St = St & vbCrLf & " OR (Sum(Eurodepositi-EuroPrelievi) IS NULL and NOT BExcl =1) "
         St = St & vbCrLf & " OR (Sum(Eurodepositi-EuroPrelievi) =0 and NOT BExcl =1))"
         ' This parenthesis closes the one opened after "as" at the start of the view.
         St = St & vbCrLf & " ) "
