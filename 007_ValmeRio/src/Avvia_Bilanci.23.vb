@@ -263,9 +263,9 @@ Partial Friend Class Avvia_Bilanci
 
         ' The three SELECTs joined by UNION must keep the same columns in the same order,
         ' including the optional Valuta, idValuta, project, office, donor and country columns. A
-        ' column added to one part must be added to the other two at the same position. UNION also
-        ' merges rows that are identical in every column.
-        StringaSql = StringaSql & vbCrLf & " " & "UNION " & " SELECT "
+        ' column added to one part must be added to the other two at the same position. UNION ALL
+        ' keeps rows that are identical in every column.
+        StringaSql = StringaSql & vbCrLf & " " & "UNION ALL " & " SELECT "
         StringaSql = StringaSql & vbCrLf & "'" & Replace(IsoValuta, "'", "''") & "' as IsoValuta , "
 
         StringaSql = StringaSql & vbCrLf & "'" & DataIni & "' as Inizio , "
@@ -470,7 +470,7 @@ Partial Friend Class Avvia_Bilanci
         End If
         On Error GoTo CreateViewErr
 
-        StringaSql = StringaSql & vbCrLf & " " & "UNION " & " SELECT "
+        StringaSql = StringaSql & vbCrLf & " " & "UNION ALL " & " SELECT "
         StringaSql = StringaSql & vbCrLf & "'" & Replace(IsoValuta, "'", "''") & "' as IsoValuta , "
 
         StringaSql = StringaSql & vbCrLf & "'" & DataIni & "' as Inizio , "
