@@ -60,6 +60,8 @@ Partial Friend Class Avvia_Bilanci
 		End If
 		If Not IsNothing.IsNt(C_Sede) Then
 			C = C & vbCrLf & ", " & C_Sede & " as idSedeCompetenza"
+		ElseIf Not IsNothing.IsNt(C_Coord) Then
+			C = C & vbCrLf & ", " & C_Coord & " as idSedeCompetenza"
 		End If
 		If Not IsNothing.IsNt(C_Donor) Then
 			C = C & vbCrLf & ", '" & Replace(C_Donor, "'", "''") & "' as Donor"
@@ -468,7 +470,7 @@ Partial Friend Class Avvia_Bilanci
 		Exit Sub
 errore: 
 		MsgBox(Err.Description)
-		Resume Next
+		Err.Raise(Err.Number, Err.Source, Err.Description)
 	End Sub
 	
 	Private Sub Option3_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Option3.Click
