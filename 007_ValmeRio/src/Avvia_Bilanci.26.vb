@@ -331,8 +331,8 @@ L0:
 		If DCValute.SelectedValue Is Nothing Then Exit Sub
 		
 		
-		' From here any failure, including CDate on the date boxes or the update itself, passes
-		' without a message.
+		' Failures reading the selection pass without a message; the euro update below reports
+		' its own.
 		On Error Resume Next
 		
 		Id_Valuta = DCValute.SelectedValue
@@ -343,6 +343,7 @@ L0:
 		' C_Sede, C_Coord, C_Stato, C_Progetto; with none set, every row in the date range is
 		' updated.
 		If Id_Valuta = 1001 Then '' soltanto per l' Euro
+			On Error GoTo L0
 			
 			
 			sql = " update " & NomeContabilità & " set  "
@@ -375,7 +376,7 @@ L0:
 					
 					If IsNothing.IsNt(C_Stato) = False Then
 						
-						StringaUtile = SediBilAmm("P", C_Stato)
+						StringaUtile = SediBilAmm(NomeContabilità, C_Stato)
 						
 						sql = sql & vbCrLf & " and "
 						' SediBilAmm's result is appended as a raw condition after "and".
@@ -407,6 +408,9 @@ L0:
 		
 		DataInizio.Focus()
 		
+		Exit Sub
+L0:
+		MsgBox(Err.Description)
 	End Sub
 	
 	Private Sub DCValute_KeyPress(ByVal eventSender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DCValute.KeyPress
@@ -540,7 +544,7 @@ L0:
             Applica_NewTassiBilLoco(C_Progetto, C_Sede, C_Coord, DataInizio.Text, DataFine.Text, 2, DCValute.Text, Id_Valuta)
 			Me.Cursor = System.Windows.Forms.Cursors.Default
 		Else
-			Resume Next
+			Exit Sub
 		End If
 	End Sub
 	
