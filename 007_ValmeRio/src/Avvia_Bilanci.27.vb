@@ -49,12 +49,10 @@ Partial Friend Class Avvia_Bilanci
         End If
         'torno a fare lo stesso controllo dato che si possono aver cancellato contabilità
         On Error GoTo L0
-' When Open raises an error, execution resumes at L0 and the Open runs again.
-L0:
+' When Open raises an error, execution goes to L0 and the report stops.
         rrcd1.Open(NomeContabilità, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
-        ' From here to the end of the method, runtime errors are ignored rather than stopping the
-        ' export.
-        On Error Resume Next
+        ' From here to the end of the method, runtime errors stop the export and are reported.
+        On Error GoTo L0
         ' The recordset is opened only to check the ledger table and is closed straight away.
         rrcd1.Close()
         BCurr = True
@@ -105,6 +103,11 @@ L0:
         Call Close_rrcd()
         ' The ledger name is set back to the double-entry default after saving.
         NomeContabilità = "Partitadoppia"
+        Exit Sub
+L0:
+        Label5.Visible = False
+        NomeContabilità = "Partitadoppia"
+        MsgBox(Err.Description)
 
     End Sub
 
