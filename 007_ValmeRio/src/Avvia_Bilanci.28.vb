@@ -119,13 +119,13 @@ Partial Friend Class Avvia_Bilanci
                     Case CheckState.Unchecked
                         ' The subtotal is debit minus credit over the group's rows, including this
                         ' blank subtotal row, and goes in the Balance column. Example: group rows
-                        ' 6 to 8 with the subtotal on row 9 gives "=SOMMA(C6:C9)-SOMMA(D6:D9)" in
+                        ' 6 to 8 with the subtotal on row 9 gives "=SUM(C6:C9)-SUM(D6:D9)" in
                         ' E9.
-                        Stringa = "=SOMMA(C" & CntRiga1 & ":C" & CntRiga & ")-SOMMA(D" & CntRiga1 & ":D" & CntRiga & ")"
+                        Stringa = "=SUM(C" & CntRiga1 & ":C" & CntRiga & ")-SUM(D" & CntRiga1 & ":D" & CntRiga & ")"
                         CntColonna = 5
                     Case Else
                         CntColonna = 6
-                        Stringa = "=SOMMA(D" & CntRiga1 & ":D" & CntRiga & ")-SOMMA(E" & CntRiga1 & ":E" & CntRiga & ")"
+                        Stringa = "=SUM(D" & CntRiga1 & ":D" & CntRiga & ")-SUM(E" & CntRiga1 & ":E" & CntRiga & ")"
                 End Select
                 MyXl.Application.Cells(CntRiga, CntColonna).Value = Stringa
                 ' The next group starts on the row after the subtotal.
