@@ -111,6 +111,7 @@ Partial Class Avvia_Bilanci
         GestisciExcel.MyXl.Application.Cells(J, K).Value = "Field"
         K = K + 1
         GestisciExcel.MyXl.Application.Cells(J, K).Value = "Branch"
+        K = K + 1
         GestisciExcel.MyXl.Application.Cells(J, K).Value = "A"
         K = K + 1
         GestisciExcel.MyXl.Application.Cells(J, K).Value = "A"
@@ -152,7 +153,7 @@ Partial Class Avvia_Bilanci
                 sql = sql & vbCrLf & " ORDER BY"
                 sql = sql & vbCrLf & "  Donor, BudgetItem"
 
-                I = ContaRigheExp(sql, OldM)
+                I = ContaRigheExp("select BudgetItem from EstraiMastri" & NomePc & " WHERE Donor like '" & Txt & "'", OldM)
                 ' OldM keeps the donor's last budget line in sort order, and the chunk loop stops
                 ' once a sheet ends on it.
                 rrcd3.Open(sql, cn, 3, 3)
@@ -211,6 +212,7 @@ Riprova:
                             M = rrcd3.Fields("BudgetItem").Value
                             rrcd3.MoveLast()
                             N = rrcd3.Fields("BudgetItem").Value
+                            O = N
                         End If
                         rrcd3.Close()
                         If N <> OldM Then
@@ -219,6 +221,7 @@ Riprova:
                             sql = sql & vbCrLf & "  EstraiMastri" & NomePc
                             sql = sql & vbCrLf & " WHERE  "
                             sql = sql & vbCrLf & " BudgetItem < '" & Replace(O, "'", "''") & "'"
+                            sql = sql & vbCrLf & " and BudgetItem >= '" & Replace(M, "'", "''") & "'"
                             sql = sql & vbCrLf & " and Donor   like '" & Txt & "'"
                             sql = sql & vbCrLf & " ORDER BY"
                             sql = sql & vbCrLf & "    BudgetItem"
@@ -264,8 +267,8 @@ Riprova:
 
                     GestisciExcel.ExportRsetInXls("A6", sql)
                     ' The range runs from the header on row 5 down. With 100 exported rows it
-                    ' reads "A5 :S106".
-                    Stringa = "A5 :S" & N_RigheRset + 6
+                    ' reads "A5 :V106".
+                    Stringa = "A5 :V" & N_RigheRset + 6
                     GestisciExcel.MyXl.Application.Visible = True
                     GestisciExcel.MyXl.Application.Cells(2, 1).select()
 
