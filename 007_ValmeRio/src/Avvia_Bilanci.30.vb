@@ -3,7 +3,7 @@ Imports Microsoft.Office.Interop
 Partial Friend Class Avvia_Bilanci
     Inherits System.Windows.Forms.Form
 
-    Private Function ContaRigheExp(ByVal Str As String, ByVal MastroEnd As String) As Integer
+    Private Function ContaRigheExp(ByVal Str As String, ByRef MastroEnd As String) As Integer
         On Error GoTo Errore
         ' Returns 0 when the query yields no rows.
         ContaRigheExp = 0
@@ -29,6 +29,15 @@ Errore:
         ' After any error the message is shown and execution carries on with the next line, so the
         ' function still returns whatever count was set.
         Resume Next
+    End Function
+
+    Private Function NomeFoglioValido(ByVal Nome As String) As String
+        Dim c As Char
+        For Each c In New Char() {":"c, "\"c, "/"c, "?"c, "*"c, "["c, "]"c}
+            Nome = Nome.Replace(c, "_"c)
+        Next
+        If Nome.Length > 31 Then Nome = Nome.Substring(0, 31)
+        Return Nome.TrimEnd("'"c)
     End Function
 
     Private Sub ExportFlowDonor(ByVal XDataInizio As Date, ByVal XDataFine As Date, ByVal xCurr As Boolean, ByVal XField As Boolean, ByVal XBitSede As Boolean, ByVal XBitProject As Boolean, ByVal X_sede As Double, ByVal X_Coord As Double, ByVal X_Progetto As Double, ByVal X_Donor As String)
@@ -154,9 +163,9 @@ Errore:
             MyXl.Application.Sheets("Flows").Copy(After:=MyXl.Application.Sheets(1))
             MyXl.Application.Sheets(2).Select()
 
-            Stringa = "Flows " & rs.Fields("finanziatore").Value
-            ' Excel rejects sheet names longer than 31 characters, so "Flows " plus a donor name
-            ' must be 25 characters or fewer.
+            Stringa = NomeFoglioValido("Flows " & rs.Fields("finanziatore").Value)
+            ' Excel rejects sheet names longer than 31 characters or holding certain characters,
+            ' so the name is cleaned and cut to 31 characters first.
             MyXl.Application.Sheets(2).Name = Stringa
             FocusSheet(Stringa)
 
@@ -174,6 +183,8 @@ Errore:
 
             rs.MoveNext()
         End While
+        rs.Close()
+        rs = Nothing
         Close_rrcd()
         Exit Sub
         Resume Next
