@@ -275,10 +275,15 @@ Partial Friend Class Avvia_Bilanci
                     & vbCrLf & ", G.Dettagli "
 
         End Select
-        ' This test always uses DareBLoco minus AvereBLoco, whichever pair BCurr selected. Groups
+        ' This test uses the same pair that BCurr selected for the columns. Groups
         ' that net to zero in that pair are dropped.
-        sql = sql _
-            & vbCrLf & " HAVING  not SUM(P.DareBLoco) - SUM(P.AvereBLoco)=0 "
+        If BCurr Then
+            sql = sql _
+                & vbCrLf & " HAVING  not SUM(P.DareBLoco) - SUM(P.AvereBLoco)=0 "
+        Else
+            sql = sql _
+                & vbCrLf & " HAVING  not SUM(P.Eurodepositi) - SUM(P.Europrelievi)=0 "
+        End If
 
         sql = sql _
             & vbCrLf & " Order BY " _
