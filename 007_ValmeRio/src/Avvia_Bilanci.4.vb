@@ -49,20 +49,20 @@ Partial Friend Class Avvia_Bilanci
         sql = sql & vbCrLf & "[ImportoContoA] [numeric](19, 2) NULL"
 
         If Not IsNt(C_Sede) Then
-            sSsql = sSsql & vbCrLf & ", [idSedeCompetenza] [int] NULL"
+            sql = sql & vbCrLf & ", [idSedeCompetenza] [int] NULL"
         Else
             If Not IsNt(C_Coord) Then
-                sSsql = sSsql & vbCrLf & ", [idSedeCompetenza] [int] NULL"
+                sql = sql & vbCrLf & ", [idSedeCompetenza] [int] NULL"
             End If
         End If
 
         If Not IsNt(C_Donor) Then
-            sSsql = sSsql & vbCrLf & ", [Donor] nvarchar(250]" & " null"
+            sql = sql & vbCrLf & ", [Donor] [nvarchar](250)" & " null"
         End If
 
 
         If Not IsNt(C_Stato) Then
-            sSsql = sSsql & vbCrLf & ", [IdStato] [int] NULL"
+            sql = sql & vbCrLf & ", [IdStato] [int] NULL"
         End If
 
         If Not IsNt(Id_Area) Then
@@ -111,9 +111,8 @@ Partial Friend Class Avvia_Bilanci
 
         'SATO PATRIMONIALE ATTIVO	----------------------------------------------------------	
 errActivo:
-        ' A failing Open jumps back to the label, which re-arms this handler and runs the Open
-        ' again. The step repeats until the query opens, with no retry limit.
-        On Error GoTo errActivo
+        ' A failing Open jumps to errApertura, which shows the error and leaves the routine.
+        On Error GoTo errApertura
         rrcd2.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         ' Row writes run under Resume Next, so a failing field assignment or Update skips to the
         ' next statement.
@@ -667,9 +666,9 @@ errProventi:
 
             End If
 
-            .Fields("IDMacroContiCogeA").Value = rrcd2.Fields("IDMacroContiCoge").Value
+            .Fields("IDMacroContiCogeA").Value = 1
             .Fields("idgruppia").Value = MemIdCodice & "T"
-            .Fields("Naturaa").Value = rrcd2.Fields("Natura").Value
+            .Fields("Naturaa").Value = "Incomes "
             .Fields("contoreporta").Value = ""
             .Fields("Mastroa").Value = MemConto
             .Fields("Contoa").Value = MemConto
@@ -706,6 +705,9 @@ errProventi:
 
 
         ' Keeps normal flow out of the handler below.
+        Exit Sub
+errApertura:
+        MsgBox(Err.Description)
         Exit Sub
 errupdate:
 
