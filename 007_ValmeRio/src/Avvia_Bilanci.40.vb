@@ -227,7 +227,7 @@ Partial Friend Class Avvia_Bilanci
     ' BExcl = 1.
     SS = SS & vbCrLf & " HAVING  "
 		SS = SS & vbCrLf & " ((Sum(Eurodepositi-EuroPrelievi) <>0) "
-		SS = SS & vbCrLf & " OR (Sum(Eurodepositi-EuroPrelievi) = NULL and NOT BExcl =1) "
+		SS = SS & vbCrLf & " OR (Sum(Eurodepositi-EuroPrelievi) IS NULL and NOT BExcl =1) "
 		SS = SS & vbCrLf & " OR (Sum(Eurodepositi-EuroPrelievi) =0 and NOT BExcl =1))"
 		SS = SS & vbCrLf & " )"
 
