@@ -117,15 +117,15 @@ Partial Class Avvia_Bilanci
         End With
         Col = 5
         MyXl.Application.Cells(Rg, Col).Value = "Starting Balance"
-        ' Check8 decides the subtotal columns. Checked, it is F minus G written in H (column 8).
-        ' Unchecked, it is E minus F written in G (column 7).
+        ' Whatever Check8 says, the subtotal is F minus G written in H (column 8), as in the other
+        ' sections: the flow rows always have their debit in F and credit in G.
         If Check8.CheckState <> CheckState.Unchecked Then
             ' Example: exported rows 8 to 11 give =SOMMA(F8:F11)-SOMMA(G8:G11).
             ApriDbSede.Stringa = "=SOMMA(F" & LastRg & ":F" & (Rg - 1) & ")-SOMMA(G" & LastRg & ":G" & (Rg - 1) & ")"
             Col = 8
         Else
-            Col = 7
-            ApriDbSede.Stringa = "=SOMMA(E" & LastRg & ":E" & (Rg - 1) & ")-SOMMA(F" & LastRg & ":F" & (Rg - 1) & ")"
+            Col = 8
+            ApriDbSede.Stringa = "=SOMMA(F" & LastRg & ":F" & (Rg - 1) & ")-SOMMA(G" & LastRg & ":G" & (Rg - 1) & ")"
         End If
 
         Dim SaldoIniziale As Double
@@ -402,10 +402,9 @@ Partial Class Avvia_Bilanci
         MyXl.Application.Cells(Rg, 5).Value = "Check Liquidity Final Balance From bookkeeping"
         If Check8.CheckState = CheckState.Unchecked Then
             ' Computed final balance minus the bookkeeping subtotal on the row just above; zero
-            ' means the two agree. The column follows the same Check8 rule as the starting
-            ' balance.
-            ApriDbSede.Stringa = "=F" & SaldoIniziale & "-F" & Rg - 1
-            Col = 5
+            ' means the two agree. Both balances are in column H.
+            ApriDbSede.Stringa = "=H" & SaldoIniziale & "-H" & Rg - 1
+            Col = 8
         Else
             Col = 8
             ApriDbSede.Stringa = "=H" & SaldoIniziale & "-H" & Rg - 1
