@@ -18,8 +18,7 @@ Partial Friend Class Avvia_Bilanci
 
         Dim I As Double
         Dim M As Double
-        ' Any runtime error jumps to the handler, which resumes at the statement after the failing
-        ' one, so the export runs on past failed cell writes.
+        ' Any runtime error jumps to the handler, which reports it and stops the export.
         On Error GoTo ErrExportRiepEuroCP
         Dim NRow As Integer
         Dim NRowSaldo As Integer
@@ -218,23 +217,23 @@ Partial Friend Class Avvia_Bilanci
             ' which lands on Debit, Credit and Balance. Without Field or Project, columns P, Q and
             ' R sum J, K and L. The offsets -8, -7 and -9 match the columns the optional titles
             ' add.
-            Stringa = "=SOMMA(R[-" & CStr(I - NUpRowCP) & "]C[-6]:RC[-6])"
+            Stringa = "=SUM(R[-" & CStr(I - NUpRowCP) & "]C[-6]:RC[-6])"
             If DetField = True Then
-                Stringa = "=SOMMA(R[-" & CStr(I - NUpRowCP) & "]C[-8]:RC[-8])"
+                Stringa = "=SUM(R[-" & CStr(I - NUpRowCP) & "]C[-8]:RC[-8])"
                 If DetProj = True Then
-                    Stringa = "=SOMMA(R[-" & CStr(I - NUpRowCP) & "]C[-9]:RC[-9])"
+                    Stringa = "=SUM(R[-" & CStr(I - NUpRowCP) & "]C[-9]:RC[-9])"
                 End If
             Else
                 If DetProj = True Then
-                    Stringa = "=SOMMA(R[-" & CStr(I - NUpRowCP) & "]C[-7]:RC[-7])"
+                    Stringa = "=SUM(R[-" & CStr(I - NUpRowCP) & "]C[-7]:RC[-7])"
                 End If
             End If
             NCol = (M + 2)
-            MyXl.Application.Cells(I, NCol).Value = Stringa
+            MyXl.Application.Cells(I, NCol).FormulaR1C1 = Stringa
             NCol = NCol + 1
-            MyXl.Application.Cells(I, NCol).Value = Stringa
+            MyXl.Application.Cells(I, NCol).FormulaR1C1 = Stringa
             NCol = NCol + 1
-            MyXl.Application.Cells(I, NCol).Value = Stringa
+            MyXl.Application.Cells(I, NCol).FormulaR1C1 = Stringa
 
 
             rrcd1.MoveNext()
@@ -249,6 +248,7 @@ Partial Friend Class Avvia_Bilanci
         MyXl.Application.Cells(I, M).Value = Stringa
         Exit Sub
 ErrExportRiepEuroCP:
-        Resume Next
+        MsgBox(Err.Description)
+        If rrcd1.State <> ObjectStateEnum.adStateClosed Then rrcd1.Close()
     End Sub
 End Class
