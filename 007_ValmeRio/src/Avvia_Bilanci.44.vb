@@ -17,6 +17,7 @@ Partial Friend Class Avvia_Bilanci
         Dim ultimariga As Integer
         Dim NomeProgetto As String
         Dim Col_Excel As Integer
+        Dim Rigo_Titoli As Double
 
         FocusSheet("TBalance")
 
@@ -77,6 +78,8 @@ Partial Friend Class Avvia_Bilanci
             MyXl.Application.Cells(Xls_Rigo, 1).Value = "Currency " & CaricaValore("valute", "descrizione", "id", Id_Valuta)
         End If
 
+        Xls_Rigo = Xls_Rigo + 1
+        Rigo_Titoli = Xls_Rigo
         Xls_Col = 0
         Xls_Col = Xls_Col + 1
         MyXl.Application.Cells(Xls_Rigo, Xls_Col).Value = "Project"
@@ -241,8 +244,8 @@ Partial Friend Class Avvia_Bilanci
         rrcd1.Close()
 
         MyXl.Application.Cells(Xls_Rigo + 1, 1).Value = ""
-        ' The subtotal range runs from row 4 down to the last written row, across columns A to T.
-        Stringa = "A4 :T" & Xls_Rigo
+        ' The subtotal range runs from the column titles row down to the last written row, across columns A to T.
+        Stringa = "A" & Rigo_Titoli & ":T" & Xls_Rigo
 
 
         MyXl.Application.Visible = True
