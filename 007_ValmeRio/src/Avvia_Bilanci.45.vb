@@ -105,6 +105,7 @@ Partial Friend Class Avvia_Bilanci
             MyXl.Application.Cells(riga, 1).Value = "Currency " & CaricaValore("valute", "descrizione", "id", Id_Valuta)
         End If
 
+        riga = riga + 1
         colonna = 0
 
         colonna = colonna + 1
