@@ -45,8 +45,8 @@ Partial Class Avvia_Bilanci
 
         Riga = 1
 
-        ' Any error from here on resumes at the next statement. A failed lookup or Excel call
-        ' leaves its cell empty and the export carries on.
+        ' Any error from here on is shown, then resumes at the next statement. A failed lookup or
+        ' Excel call leaves its cell empty and the export carries on.
         On Error GoTo ErrAutoFit
         xlSheet.Range("A1:Z5").Select()
         xlSheet.Range("A1:Z5").Font.Bold = True
@@ -71,11 +71,15 @@ Partial Class Avvia_Bilanci
         Riga = Riga + 1
         GestisciExcel.MyXl.Application.Cells.Item(Riga, 1).Value = "Between " & Me.DataInizio.Text & " al " & Me.DataFine.Text
         If IsNt(Id_Valuta) = False Then
+            If Riga < 4 Then
             Riga = Riga + 1
             FormattaRiga(Riga)
 
 
             GestisciExcel.MyXl.Application.Cells.Item(Riga, 1).Value = "Currency " & CaricaValore("valute", "descrizione", "id", Id_Valuta)
+            Else
+                GestisciExcel.MyXl.Application.Cells.Item(Riga, 1).Value = GestisciExcel.MyXl.Application.Cells.Item(Riga, 1).Value & " - Currency " & CaricaValore("valute", "descrizione", "id", Id_Valuta)
+            End If
         End If
         ' Titles are pinned to row 5 because the data export starts at A6 and the subtotal range
         ' starts at A5. Subtotal needs the title row as its header.
@@ -141,7 +145,7 @@ Partial Class Avvia_Bilanci
             GestisciExcel.MyXl.Application.Range(Stringa).Select()
             ' The indexes are 1-based positions within the selected range, which starts at column
             ' A. They must move if title columns are added or reordered.
-            Dim TotalList() As Integer = {10, 11, 12, 13} ' Array specifying which columns to subtotal.
+            Dim TotalList() As Integer = {11, 12, 13, 14} ' Array specifying which columns to subtotal.
             ' Excel adds a total row at each change of value in column A. Rows must arrive ordered
             ' by that column to get one total per field. Replace:=True drops any earlier
             ' subtotals.
@@ -154,6 +158,7 @@ Partial Class Avvia_Bilanci
 
 
 ErrAutoFit:
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation)
         Resume Next
 
     End Sub
