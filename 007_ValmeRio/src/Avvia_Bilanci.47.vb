@@ -57,10 +57,9 @@ Partial Class Avvia_Bilanci
 
             sql &= vbCrLf & "          and ("
             sql &= vbCrLf & "           BB.idsedecompetenza= " & C_Coord
-            ' AreeGeografiche is not joined inside this subquery. The name resolves to the outer
-            ' query's join, which is added only when C_Coord is set, so this branch and that join
-            ' must keep the same condition.
-            sql &= vbCrLf & "          OR AreeGeografiche.IdSedePrincipale = " & C_Coord
+            ' The coordination office is looked up in AreeGeografiche from the line's
+            ' administering office, inside this subquery.
+            sql &= vbCrLf & "          OR EXISTS (SELECT AG.IdSede FROM AreeGeografiche AS AG WHERE AG.IdSede = BB.IdSedeAmm AND AG.IdSedePrincipale = " & C_Coord & ")"
             sql &= vbCrLf & "           Or "
             sql &= vbCrLf & "           BB.idsedeamm= " & C_Coord
             sql &= vbCrLf & "            )"
@@ -132,8 +131,8 @@ Partial Class Avvia_Bilanci
         sql &= vbCrLf & " gruppicoge AS G "
         sql &= vbCrLf & " INNER JOIN  " & NomeContabilità & " AS P ON G.IDGruppo = P.idgruppo"
         sql &= vbCrLf & " INNER JOIN  PROGETTI ON Progetti.id = p.IdProgettoRendiconto"
-        ' The coordination filters in the outer WHERE and in the Loco subquery name
-        ' AreeGeografiche without joining it, so this join must stay under the same condition. As
+        ' The coordination filter in the outer WHERE names AreeGeografiche without joining it,
+        ' so this join must stay under the same condition. As
         ' an inner join it also drops lines whose administering office has no AreeGeografiche row.
         If IsNt(C_Coord) = False Then
             sql &= vbCrLf & "        INNER JOIN  AreeGeografiche ON P.IdSedeAmm = AreeGeografiche.IdSede"
@@ -306,9 +305,9 @@ Partial Class Avvia_Bilanci
 
             sql &= vbCrLf & "          and ("
             sql &= vbCrLf & "           BB.idsedecompetenza= " & C_Coord
-            ' AreeGeografiche resolves to the outer query's join, not to anything in this
-            ' subquery, so it exists only under the same C_Coord condition as the join.
-            sql &= vbCrLf & "          OR AreeGeografiche.IdSedePrincipale = " & C_Coord
+            ' The coordination office is looked up in AreeGeografiche from the line's
+            ' administering office, inside this subquery.
+            sql &= vbCrLf & "          OR EXISTS (SELECT AG.IdSede FROM AreeGeografiche AS AG WHERE AG.IdSede = BB.IdSedeAmm AND AG.IdSedePrincipale = " & C_Coord & ")"
             sql &= vbCrLf & "           Or "
             sql &= vbCrLf & "           BB.idsedeamm= " & C_Coord
             sql &= vbCrLf & "            )"
