@@ -213,7 +213,7 @@ Partial Class Avvia_Bilanci
                 sql = sql & vbCrLf & "        FN.finanziatore like '" & Replace(C_Donor, "'", "''") & "'"
                 sql = sql & vbCrLf & "   )))  "
             End If
-            If Escluso = True Then sSsql += ESoloLocoRifatta(C_Sede)
+            If Escluso = True Then sql += ESoloLocoRifatta(C_Sede)
             sql = sql & vbCrLf & " and (NOT EXISTS"
             sql = sql & vbCrLf & " (SELECT  numerotransazione From " & NomeContabilità & "  AS B "
             sql = sql & vbCrLf & "  WHERE"
@@ -235,6 +235,8 @@ Partial Class Avvia_Bilanci
                 sql = sql & vbCrLf & ", P.IdSedeCompetenza "
                 sql = sql & vbCrLf & ", P.IdSedeAmm "
 
+            Else
+                sql = sql & vbCrLf & ", P.IdSedeCompetenza "
             End If
             If DetProj = Gruppo Then
                 sql = sql & vbCrLf & ", P.idprogettorendiconto"
@@ -380,7 +382,7 @@ Partial Class Avvia_Bilanci
                 sql = sql & vbCrLf & "   )))  "
             End If
 
-            If Escluso = True Then sSsql += ESoloLocoRifatta(C_Sede)
+            If Escluso = True Then sql += ESoloLocoRifatta(C_Sede)
             sql = sql & vbCrLf & " and (NOT EXISTS"
             sql = sql & vbCrLf & " (SELECT  numerotransazione From " & NomeContabilità & "  AS B "
             sql = sql & vbCrLf & "  WHERE"
