@@ -141,7 +141,7 @@ Partial Class Avvia_Bilanci
         End If
 
         If Escluso = True Then
-            sSsql = sSsql & StampaRicevuta.ESoloLocoRifatta(C_Sede)
+            sql = sql & StampaRicevuta.ESoloLocoRifatta(C_Sede)
         End If
 
 
@@ -249,10 +249,11 @@ errexit:
         NomeContabilità = "Partitadoppia"
         rrcd1.Open(NomeContabilità, cn, 2, 3, -1)
 
-        ' From here on, runtime errors do not stop the sub, and later steps run even if an earlier
-        ' one fails.
+        ' A failure to close the recordset is ignored; runtime errors in the exports stop the sub
+        ' before the workbook is saved.
         On Error Resume Next
         rrcd1.Close()
+        On Error GoTo 0
 
         ExportRiepEuroCP()
         ExportRiepBilEuroCP()
@@ -314,6 +315,7 @@ errexit:
 
         On Error Resume Next
         rrcd1.Close()
+        On Error GoTo 0
 
 
         GetExcel(NomeFolderTemp & "\Flows.xlsx")
