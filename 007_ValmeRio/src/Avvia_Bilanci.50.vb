@@ -84,6 +84,8 @@ Partial Class Avvia_Bilanci
 
                 'Titoli colonne
 
+                Riga = Riga + 1
+                A1 = "A" & (Riga + 1)
                 Dim Colonna As Integer = 0
                 Colonna = Colonna + 1
                 MyXl.Application.Cells(Riga, Colonna).Value = "Quadro Bil."
@@ -184,6 +186,8 @@ Partial Class Avvia_Bilanci
 
                 'Titoli colonne
 
+                Riga = Riga + 1
+                A1 = "A" & (Riga + 1)
                 Dim Colonna As Integer = 0
                 Colonna = Colonna + 1
                 MyXl.Application.Cells(Riga, Colonna).Value = "Quadro Bil."
