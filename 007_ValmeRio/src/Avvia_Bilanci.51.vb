@@ -81,6 +81,9 @@ Partial Class Avvia_Bilanci
                 ' When the project does not belong to the chosen area, the export stops before any
                 ' data is written.
                 If Id_Area <> CaricaValore("AreaBilProgetti", "IdAreaBil", "idprogetto", C_Progetto) Then
+                    xlBook.Close(False)
+                    Cursor = Cursors.Default
+                    Me.Cursor = Cursors.Default
                     Exit Sub
                 End If
             End If
@@ -93,7 +96,7 @@ Partial Class Avvia_Bilanci
                 StampaBilancioBisValutaProgetto(DataInizio.Text, DataFine.Text, C_Progetto, C_Sede, "Euro", True, False)
             Else
             End If
-            EsportaBilProgettoInXls(AR, Rig)
+            EsportaBilProgettoInXls("A" & CStr(Rig + 2), Rig + 1)
         Else
             ' An area without a project uses the same branch extraction and export as a chosen
             ' branch.
