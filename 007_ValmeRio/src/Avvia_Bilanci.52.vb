@@ -54,11 +54,12 @@ Partial Friend Class Avvia_Bilanci
 Inizio:
         'apre il database
         rrcd1.Open(NomeContabilità, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-        ' On Error Resume Next stays in force for the rest of this handler, so any later failing
-        ' Excel or export call is skipped without a message.
+        ' On Error Resume Next covers only the close below; later failing Excel or export calls
+        ' raise their error.
         On Error Resume Next
         'chiude il database
         rrcd1.Close()
+        On Error GoTo 0
 
         Label5.Visible = True
 
@@ -203,6 +204,7 @@ Inizio:
         On Error Resume Next
         'chiude il database
         rrcd1.Close()
+        On Error GoTo 0
 
         Label5.Visible = True
 
