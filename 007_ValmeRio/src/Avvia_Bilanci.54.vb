@@ -58,7 +58,7 @@ Partial Friend Class Avvia_Bilanci
 		
 		
 		
-		On Error GoTo L0
+		On Error GoTo Errore
 		
 L0: 
 		
@@ -222,6 +222,15 @@ L0:
 		
 		SalvaXls(NomeFile)
 		
+		ConField = False
+		cn.Execute("DROP Table ExpStatoDonor" & NomePc)
+		NomeContabilità = "Partitadoppia"
+		Exit Sub
+Errore: 
+		MsgBox(Err.Description)
+		Resume Pulizia
+Pulizia: 
+		On Error Resume Next
 		ConField = False
 		cn.Execute("DROP Table ExpStatoDonor" & NomePc)
 		NomeContabilità = "Partitadoppia"
