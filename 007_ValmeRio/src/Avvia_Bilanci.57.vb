@@ -68,8 +68,8 @@ Partial Friend Class Avvia_Bilanci
 		If Not IsNothing.IsNt(C_Stato) Then
 			MySql = MySql & vbCrLf & ", " & C_Stato & " as IdStato"
 		End If
-		' Grouping by IdValuta gives one row per account per currency. The local view has no
-		' currency column, so each currency row receives the same local totals.
+		' Grouping by IdValuta gives one row per account per currency. The local view groups the
+		' same way, and the combined view joins on the currency too.
 		MySql = MySql & vbCrLf & ", P.IdValuta"
 		MySql = MySql & vbCrLf & "         FROM  gruppicoge INNER JOIN"
 		MySql = MySql & vbCrLf & "         OrdineBilancio ON OrdineBilancio.IDMacroContiCoge = gruppicoge.IDMacro "
@@ -252,6 +252,7 @@ Partial Friend Class Avvia_Bilanci
 		If Not IsNothing.IsNt(C_Stato) Then
 			MySql = MySql & vbCrLf & ", " & C_Stato & " as IdStato"
 		End If
+		MySql = MySql & vbCrLf & ", P.IdValuta"
 		MySql = MySql & vbCrLf & "         FROM  gruppicoge INNER JOIN"
 		MySql = MySql & vbCrLf & "         OrdineBilancio ON OrdineBilancio.IDMacroContiCoge = gruppicoge.IDMacro INNER JOIN"
 		MySql = MySql & vbCrLf & "         PN_Loco P ON gruppicoge.IDGruppo = P.idgruppo LEFT OUTER JOIN"
@@ -349,6 +350,7 @@ Partial Friend Class Avvia_Bilanci
 		MySql = MySql & vbCrLf & " gruppicoge.CDir,"
 		MySql = MySql & vbCrLf & " gruppicoge.Dettagli"
 		MySql = MySql & vbCrLf & ", gruppicoge.BExcl"
+		MySql = MySql & vbCrLf & ", P.IdValuta"
 		MySql = MySql & vbCrLf & " HAVING  ((Sum(Eurodepositi-EuroPrelievi) <>0) OR (Sum(Eurodepositi-EuroPrelievi) =0 and NOT BExcl =1))"
 		MySql = MySql & vbCrLf & " )"
 
@@ -388,6 +390,7 @@ Partial Friend Class Avvia_Bilanci
 		MySql = MySql & vbCrLf & " , case when EstrazioneBilancioProgettoSoloLoco.ValutaLoco IS NULL THEN 0 ELSE EstrazioneBilancioProgettoSoloLoco.ValutaLoco END AS ValutaLoco"
 		MySql = MySql & vbCrLf & " , case when EstrazioneBilancioProgettoSoloLoco.SaldoLoco IS NULL THEN 0 ELSE EstrazioneBilancioProgettoSoloLoco.SaldoLoco END as SaldoLoco"
 		MySql = MySql & vbCrLf & " , EstrazioneBilancioProgettoCompl.Id_sede"
+		MySql = MySql & vbCrLf & " , EstrazioneBilancioProgettoCompl.IdValuta"
 		' The left join keeps every full-ledger row. A NULL in any join key never matches, so that
 		' row gets 0 local totals.
 		MySql = MySql & vbCrLf & " FROM  EstrazioneBilancioProgettoCompl LEFT  JOIN"
@@ -395,6 +398,7 @@ Partial Friend Class Avvia_Bilanci
 		MySql = MySql & vbCrLf & " AND EstrazioneBilancioProgettoCompl.IDMacro = EstrazioneBilancioProgettoSoloLoco.IDMacro"
 		MySql = MySql & vbCrLf & " AND EstrazioneBilancioProgettoCompl.IdGruppi = EstrazioneBilancioProgettoSoloLoco.IdGruppi"
 		MySql = MySql & vbCrLf & " AND EstrazioneBilancioProgettoCompl.contoreport = EstrazioneBilancioProgettoSoloLoco.contoreport "
+		MySql = MySql & vbCrLf & " AND EstrazioneBilancioProgettoCompl.IdValuta = EstrazioneBilancioProgettoSoloLoco.IdValuta "
 
 		MySql = MySql & vbCrLf & " )"
 
