@@ -193,7 +193,7 @@ Partial Friend Class Avvia_Bilanci
                 Me.Label26.Text = "Área actividades"
                 Me.Label3.Text = "Proyecto"
                 Me.Label4.Text = "Rama"
-                Me.Label5.Text = "Seja paciente, trabalho em andamento!"
+                Me.Label5.Text = "¡Ten paciencia, el trabajo está en progreso!"
                 Me.Label6.Text = "Non Utilice Rama Adm."
                 Me.Label7.Text = "Detalle cuenta"
                 Me.Label8.Text = "Proyectos Detalle"
