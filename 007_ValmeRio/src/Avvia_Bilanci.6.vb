@@ -128,7 +128,7 @@ L0:
             Do Until rrcd2.EOF
                 ' A key change closes the previous group. Its running subtotal is written on that
                 ' group's last row, then the totals reset.
-                If Not MemIdGruppi = rrcd2.Fields("IdGruppi").Value Then
+                If Not MemIdGruppi = rrcd2.Fields("IdGroup").Value Then
                     sql = "select * from BilancioSezioniContra "
 
                     sql = sql & vbCrLf & " where idgroup like '" & TestoSql(MemIdGruppi) & "' "
@@ -282,6 +282,8 @@ L0:
 
         ' Credit-side pass. Extraction rows with idmacro 2 fill the A columns of the idmacro 1
         ' rows.
+        ' IdGruppi of the previous credit row, used to label the subtotal row of a closing group.
+        Dim memIdGruppiA As Object = Nothing
         sql = "select * from EstrazioneBilancioRpt where idmacro = 2"
         sql = sql & vbCrLf & " ORDER BY"
         sql = sql & vbCrLf & " IsoValuta, Inizio, Fine, Ordine,   IDMacro, IdAreaBil, IdProgettoRendiconto,  IdGruppi,  Contoreport,  Saldo"
@@ -309,7 +311,7 @@ L1:
 
 
             Do Until rrcd2.EOF
-                If Not MemIdGruppi = rrcd2.Fields("IdGruppi").Value Then
+                If Not MemIdGruppi = rrcd2.Fields("IdGroup").Value Then
                     sql = "select * from BilancioSezioniContra "
 
                     sql = sql & vbCrLf & " where idgroup like '" & TestoSql(MemIdGruppi) & "' "
@@ -343,7 +345,7 @@ L1:
                         rrcd1.Fields("idprogettorendiconto").Value = 10000001
 
                         rrcd1.Fields("IDMacroContiCogeD").Value = 3
-                        rrcd1.Fields("idgruppia").Value = rrcd2.Fields("IdGruppi").Value
+                        rrcd1.Fields("idgruppia").Value = memIdGruppiA
                         rrcd1.Fields("IdGroup").Value = MemIdGruppi
 
 
@@ -428,6 +430,7 @@ L1:
                 ImportoSottocontoA += rrcd2.Fields("saldo").Value * -1
                 ImportoContoA += rrcd2.Fields("saldo").Value * -1
                 ImportoMastroA += rrcd2.Fields("saldo").Value * -1
+                memIdGruppiA = rrcd2.Fields("IdGruppi").Value
 
 
                 rrcd1.Update()
@@ -446,11 +449,10 @@ L1:
 
             sql = "select * from BilancioSezioniContra "
 
-            ' The final credit subtotal is found by idgruppid and a credit macro of 2, not by
-            ' idgroup as inside the loop.
-            sql = sql & vbCrLf & " where idgruppid like '" & TestoSql(MemIdGruppi) & "' "
+            ' The final credit subtotal is found by idgroup and idmacro 1, as inside the loop.
+            sql = sql & vbCrLf & " where idgroup like '" & TestoSql(MemIdGruppi) & "' "
 
-            sql = sql & vbCrLf & " and idmacroconticogea = 2 order by id "
+            sql = sql & vbCrLf & " and idmacro = 1 order by id "
 
             rrcd1.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
@@ -547,7 +549,7 @@ L2:
                         rrcd1.Fields("IdMacro").Value = 2
                         rrcd1.Fields("ordine").Value = 2
 
-                        rrcd1.Fields("IdGroup").Value = MemIdGroup
+                        rrcd1.Fields("IdGroup").Value = MemIdGruppi
 
                         rrcd1.Fields("IsoValuta").Value = rrcd2.Fields("IsoValuta").Value
 
@@ -617,7 +619,7 @@ L2:
                             rrcd1.Fields("IdMacro").Value = 2
                             rrcd1.Fields("ordine").Value = 2
 
-                            rrcd1.Fields("IdGroup").Value = MemIdGroup
+                            rrcd1.Fields("IdGroup").Value = MemIdGruppi
 
                             rrcd1.Fields("IsoValuta").Value = rrcd2.Fields("IsoValuta").Value
 
@@ -685,7 +687,7 @@ L2:
                         rrcd1.Fields("IdMacro").Value = 2
                         rrcd1.Fields("ordine").Value = 2
 
-                        rrcd1.Fields("IdGroup").Value = MemIdGroup
+                        rrcd1.Fields("IdGroup").Value = MemIdGruppi
 
                         rrcd1.Fields("IsoValuta").Value = rrcd2.Fields("IsoValuta").Value
 
@@ -811,7 +813,7 @@ L2:
                 rrcd1.Fields("IdMacro").Value = 2
                 rrcd1.Fields("ordine").Value = 2
 
-                rrcd1.Fields("IdGroup").Value = MemIdGroup
+                rrcd1.Fields("IdGroup").Value = MemIdGruppi
 
                 rrcd1.Fields("IsoValuta").Value = rrcd2.Fields("IsoValuta").Value
 
@@ -908,7 +910,7 @@ L3:
                         rrcd1.Fields("IdMacro").Value = 2
                         rrcd1.Fields("ordine").Value = 2
 
-                        rrcd1.Fields("IdGroup").Value = MemIdGroup
+                        rrcd1.Fields("IdGroup").Value = MemIdGruppi
 
                         rrcd1.Fields("IsoValuta").Value = rrcd2.Fields("IsoValuta").Value
 
@@ -974,7 +976,7 @@ L3:
                         rrcd1.Fields("IdMacro").Value = 2
                         rrcd1.Fields("ordine").Value = 2
 
-                        rrcd1.Fields("IdGroup").Value = MemIdGroup
+                        rrcd1.Fields("IdGroup").Value = MemIdGruppi
 
                         rrcd1.Fields("IsoValuta").Value = rrcd2.Fields("IsoValuta").Value
 
@@ -1034,7 +1036,7 @@ L3:
                         rrcd1.Fields("IdMacro").Value = 2
                         rrcd1.Fields("ordine").Value = 2
 
-                        rrcd1.Fields("IdGroup").Value = MemIdGroup
+                        rrcd1.Fields("IdGroup").Value = MemIdGruppi
 
                         rrcd1.Fields("IsoValuta").Value = rrcd2.Fields("IsoValuta").Value
 
@@ -1177,7 +1179,7 @@ L3:
                 rrcd1.Fields("IdMacro").Value = 2
                 rrcd1.Fields("ordine").Value = 2
 
-                rrcd1.Fields("IdGroup").Value = MemIdGroup
+                rrcd1.Fields("IdGroup").Value = MemIdGruppi
 
                 rrcd1.Fields("IsoValuta").Value = rrcd2.Fields("IsoValuta").Value
 
@@ -1231,7 +1233,8 @@ L3:
         sql = sql & vbCrLf & " LEFT(IdGruppiD, 1)"
         sql = sql & vbCrLf & " HAVING      (IDMacroContiCogeD = 3) AND (NOT (SUM(ImportoD) IS NULL))"
 
-        On Error GoTo L1
+L5:
+        On Error GoTo L5
         rrcd2.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         On Error Resume Next
 
@@ -1256,6 +1259,10 @@ L3:
                 sql = "select * from BilancioSezioniContra where idgruppiD like '" & TestoSql(rrcd2.Fields("IdGruppi").Value) & "T' "
 
                 .Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+                If .EOF Then
+                    .AddNew()
+                    .Fields("idgruppiD").Value = rrcd2.Fields("IdGruppi").Value & "T"
+                End If
 
                 .Fields("ImportoContoD").Value = rrcd2.Fields("saldo").Value
 
@@ -1283,9 +1290,8 @@ L3:
         sql = sql & vbCrLf & " IDMacroContiCogeA,"
         sql = sql & vbCrLf & " IdAreaBil,"
         sql = sql & vbCrLf & " IdProgettoRendiconto,"
-        ' The grouping key comes from IdGruppiD even for the credit totals. The write below
-        ' matches it against idgruppia.
-        sql = sql & vbCrLf & " LEFT(IdGruppiD, 1) AS IdGruppi,"
+        ' The grouping key comes from IdGruppiA, the column the write below matches it against.
+        sql = sql & vbCrLf & " LEFT(IdGruppiA, 1) AS IdGruppi,"
         sql = sql & vbCrLf & " SUM(ImportoSottocontoA) As Saldo"
 
         sql = sql & vbCrLf & " From BilancioSezioniContra"
@@ -1293,10 +1299,11 @@ L3:
         sql = sql & vbCrLf & " IDMacroContiCogeA,"
         sql = sql & vbCrLf & " IdAreaBil,"
         sql = sql & vbCrLf & " IdProgettoRendiconto,"
-        sql = sql & vbCrLf & " LEFT(IdGruppiD, 1)"
+        sql = sql & vbCrLf & " LEFT(IdGruppiA, 1)"
         sql = sql & vbCrLf & " HAVING      (IDMacroContiCogeA = 2) AND (NOT (SUM(ImportoA) IS NULL))"
 
-        On Error GoTo L1
+L6:
+        On Error GoTo L6
         rrcd2.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         On Error Resume Next
 
@@ -1355,7 +1362,8 @@ L3:
         sql = sql & vbCrLf & " IdAreaBil,"
         sql = sql & vbCrLf & " IdProgettoRendiconto"
         sql = sql & vbCrLf & " HAVING      (IDMacroContiCogeD = 4) AND (NOT (SUM(ImportoD) IS NULL))"
-        On Error GoTo L1
+L7:
+        On Error GoTo L7
         rrcd2.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         On Error Resume Next
 
@@ -1411,7 +1419,8 @@ L3:
         sql = sql & vbCrLf & " IdAreaBil,"
         sql = sql & vbCrLf & " IdProgettoRendiconto"
         sql = sql & vbCrLf & " HAVING      (IDMacroContiCogeA = 1) AND (NOT (SUM(ImportoA) IS NULL))"
-        On Error GoTo L1
+L8:
+        On Error GoTo L8
         rrcd2.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         On Error Resume Next
         If Not rrcd2.EOF Then
