@@ -139,6 +139,7 @@ Partial Friend Class Avvia_Bilanci
 		cn.Execute(sql)
 		sql = " DROP VIEW EstrazioneFondoApportoTerziEuro" & NomePc
 		cn.Execute(sql)
+		On Error GoTo Coderr
 
 		GetExcel(NomeFolderTemp & "\AnalisiProgetti.xlsx")
 		MyXl.Application.Visible = True
@@ -274,6 +275,7 @@ Coderr:
 		' field.
 		CreaVistaAllegatiBilancio((Anno))
 		rrcd1.Open("EstrazioneAllegatiBilancioPC", cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+		If rrcd1.State <> ObjectStateEnum.adStateOpen Then Exit Sub
 		If rrcd1.EOF = False Then
 			ProgressBar1.Visible = True
 			rrcd1.MoveLast()
