@@ -128,7 +128,10 @@ Partial Friend Class Avvia_Bilanci
 			If Not IsNt(Id_Area) Then
 				' With an area chosen, a project outside that area ends the handler here with no
 				' message and no report.
-				If Id_Area <> CaricaValore("AreaBilProgetti", "IdAreaBil", "idprogetto", C_Progetto) Then Exit Sub
+				If Id_Area <> CaricaValore("AreaBilProgetti", "IdAreaBil", "idprogetto", C_Progetto) Then
+					Me.Cursor = Cursors.Default
+					Exit Sub
+				End If
 			End If
 			StampaBilancioProgettoValuta(CDate(DataInizio.Text), CDate(DataFine.Text), C_Progetto, "Euro", True, True)
 			StampaMovimentiSede(CDate(DataInizio.Text), CDate(DataFine.Text), "Euro")
