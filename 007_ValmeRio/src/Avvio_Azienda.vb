@@ -224,7 +224,7 @@ ByVal Server_Name As String, ByVal NomedataB As String) As Boolean
 
 			Stringa = Controlla_Likestringa(Stringa)
 
-			sql = sql & vbCrLf & " Nometerminale like '" & Controlla_Likestringa(Stringa) & "'"
+			sql = sql & vbCrLf & " Nometerminale like '" & Stringa & "'"
 			With Rs
 				.Open(sql, cn_Aziende, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
