@@ -189,7 +189,8 @@ Friend Class Avvio_Bilanci
             If IsNt(rrcd0.Fields("idsedecompetenza").Value) = False Then
                 TblInput = TblInput & " and  idsedecompetenza = " & rrcd0.Fields("idsedecompetenza").Value
             Else
-                TblInput = TblInput & " and  idsedecompetenza = 1"
+                C_SedeCompetenza = Sede_progetto(rrcd0.Fields("idProgettoRendiconto").Value)
+                TblInput = TblInput & " and  idsedecompetenza = " & C_SedeCompetenza
             End If
             rrcd1.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If rrcd1.EOF Then
@@ -291,8 +292,8 @@ Friend Class Avvio_Bilanci
             Passo_attuale = 0
             ' This is a control break over rows ordered by idchiave. When a level key changes, a
             ' subtotal row for the previous key is written before the current detail row. The
-            ' Livello1 break runs first and resets TotaleEuro, which the livello0 break then
-            ' writes, so the order of these blocks decides what the livello0 subtotal holds.
+            ' Livello1 break does not reset TotaleEuro, so the livello0 break writes the total of
+            ' its whole group.
             While rrcd0.EOF = False
                 If rrcd0.Fields("Livello1").Value <> Livello1 Then
                     rrcd1.AddNew()
@@ -301,7 +302,6 @@ Friend Class Avvio_Bilanci
                     rrcd1.Fields("ProgressivoConto").Value = progressivoValuta
                     rrcd1.Fields("ProgressivoEuroConto").Value = ProgressivoEuro
                     rrcd1.Update()
-                    TotaleEuro = 0
                     progressivoValuta = 0
                     ProgressivoEuro = 0
                     Livello1 = rrcd0.Fields("Livello1").Value
@@ -345,6 +345,24 @@ Friend Class Avvio_Bilanci
                 ProgressBar1.Value = Passo_attuale
                 rrcd0.MoveNext()
             End While
+            rrcd1.AddNew()
+            rrcd1.Fields("idchiave").Value = Livello1 & ".zzz"
+            rrcd1.Fields("ProgressivoEuroMastro").Value = TotaleEuro
+            rrcd1.Fields("ProgressivoConto").Value = progressivoValuta
+            rrcd1.Fields("ProgressivoEuroConto").Value = ProgressivoEuro
+            rrcd1.Update()
+            progressivoValuta = 0
+            ProgressivoEuro = 0
+            rrcd1.AddNew()
+            rrcd1.Fields("idchiave").Value = livello0 & ".zzz"
+            rrcd1.Fields("ProgressivoEuroMastro").Value = TotaleEuro
+            rrcd1.Update()
+            TotaleEuro = 0
+            rrcd1.AddNew()
+            rrcd1.Fields("idchiave").Value = gruppo1 & ".zzz"
+            rrcd1.Fields("ProgressivoEuroMastro").Value = GranTotaleEuro
+            rrcd1.Update()
+            GranTotaleEuro = 0
         End If
         Cursor = System.Windows.Forms.Cursors.Default
         ProgressBar1.Visible = False
