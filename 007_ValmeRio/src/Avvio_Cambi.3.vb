@@ -66,7 +66,7 @@ Partial Friend Class Avvio_Cambi
 		If MsgBox(S_AskImport & " Tab. InforEuro!", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
 			CommonDialog1Open.FileName = "CambiInforEuro.Txt"
 			CommonDialog1Open.Filter = "Text files | CambiInforEuro*.txt"
-			CommonDialog1Open.ShowDialog()
+			If CommonDialog1Open.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then CommonDialog1Open.FileName = ""
 			' Nothing is imported when the dialog leaves no file name.
 			If Not IsNt(CommonDialog1Open.FileName) Then
 				On Error GoTo errori
@@ -132,7 +132,7 @@ Partial Friend Class Avvio_Cambi
 			Label1.Text = "Cambi UIC"
 			CommonDialog1Open.FileName = "CambiUic.Txt"
 			CommonDialog1Open.Filter = "Text files | *UIC*.txt"
-			CommonDialog1Open.ShowDialog()
+			If CommonDialog1Open.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then CommonDialog1Open.FileName = ""
 			If Not IsNt(CommonDialog1Open.FileName) Then
 				On Error GoTo errori
 				ImportazioneUICTxt(CommonDialog1Open.FileName)
@@ -160,10 +160,10 @@ Partial Friend Class Avvio_Cambi
 						If .EOF Then
 							.AddNew()
 						End If
-						.Fields("IsoValuta").Value = Trim(rrcd0.Fields("IsoValuta").Value)
+						.Fields("IsoValuta").Value = Trim(Replace(rrcd0.Fields("IsoValuta").Value, """", ""))
 						' The currency id is looked up from the just-assigned ISO code. The code
-						' itself is trimmed but, unlike the other imports, its double quotes are
-						' kept.
+						' itself is trimmed and, as in the other imports, its double quotes are
+						' stripped.
 						Id_valuta = F_Valuta(.Fields("IsoValuta").Value)
 						.Fields("IdValuta").Value = Id_valuta
 						
@@ -191,7 +191,7 @@ Partial Friend Class Avvio_Cambi
 			Label1.Text = "Cambi UN"
 			CommonDialog1Open.FileName = "CambiUn.Txt"
 			CommonDialog1Open.Filter = "Text files | *UN.txt"
-			CommonDialog1Open.ShowDialog()
+			If CommonDialog1Open.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then CommonDialog1Open.FileName = ""
 			If Not IsNt(CommonDialog1Open.FileName) Then
 				On Error GoTo errori
 				ImportazioneUNTxt(CommonDialog1Open.FileName)
@@ -326,6 +326,10 @@ errori:
 	End Sub
 	
 	Private Sub Command24_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command24.Click
+		If Not AB_Inserisci Then
+			MsgBox(S_NonAutorizzato)
+			Exit Sub
+		End If
 		LoadForm("cambInfoEuroImportaCsv", True)
 		Me.Hide()
 	End Sub
