@@ -26,6 +26,7 @@ Partial Friend Class Avvio_Cambi
             rrcd1.MoveFirst()
         End If
 
+        If rrcd1.EOF = True Then GoTo Esci
         ' The first row is normalised here because the loop starts with MoveNext. An end on 30 Dec
         ' becomes 31 Dec, and a start on 31 Dec becomes 1 Jan of the next year.
         If Month(rrcd1("Fine").Value) = 12 And Day(rrcd1("Fine").Value) = 30 Then
@@ -135,8 +136,8 @@ Partial Friend Class Avvio_Cambi
                         End If
 
                     End If
-                    ' From here on, errors no longer jump to Errore for the rest of the procedure.
-                    On Error Resume Next
+                    ' Errors here still jump to Errore, like the rest of the procedure.
+                    On Error GoTo Errore
                     rrcd1.Update()
                     ' Only surviving rows reach this point, so the reference always stays the last
                     ' kept period. Deleted rows bypass it through Prossimo.
