@@ -345,7 +345,7 @@ Partial Friend Class Avvio_Cambi
             VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & " CambiDiretti.Tasso, "
             ' In CambiDiretti, a period sequence belongs to one currency within one project.
             ' Duplicates and gaps are looked for within that pair.
-            VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & "  CASE WHEN  (SELECT  COUNT(Inizio)  FROM   Cambi CIE "
+            VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & "  CASE WHEN  (SELECT  COUNT(Inizio)  FROM   CambiDiretti CIE "
             VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & "              WHERE   IdValuta = CambiDiretti.IdValuta "
             VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & "              AND Inizio = CambiDiretti.Inizio "
             VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & "              AND IdProgetto = CambiDiretti.IdProgetto) > 1 THEN 'Doubled' "
@@ -379,8 +379,9 @@ Partial Friend Class Avvio_Cambi
             VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & "   (SELECT INIZIO  FROM CambiDiretti  AS CD2"
             VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & "            WHERE        (Inizio = DATEADD(Day, 1, CambiDiretti.Fine))"
             VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & "            AND NOT (Day(Inizio) = 31) "
+            VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & "              And (IdProgetto =  CambiDiretti.IdProgetto)  "
             VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & "            AND (IdValuta = CambiDiretti.IdValuta))) "
-            VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & "            AND Inizio <  (SELECT   MAX(inizio) FROM Cambi AS CD3) THEN 'Missing Following Date' "
+            VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & "            AND Inizio <  (SELECT   MAX(inizio) FROM CambiDiretti AS CD3) THEN 'Missing Following Date' "
             VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & " ELSE '' END AS CheckE"
             VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & ",  P.TitoloBreve as Project"
             VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & ",  CambiDiretti.idValuta"
@@ -427,7 +428,7 @@ Partial Friend Class Avvio_Cambi
             VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & "            AND NOT (Day(Inizio) = 31) "
             VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & "              And (IdProgetto =  CambiDiretti.IdProgetto)  "
             VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & "            AND (IdValuta = CambiDiretti.IdValuta)) "
-            VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & "            AND Inizio <  (SELECT   MAX(inizio) FROM Cambi AS CD3))  "
+            VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & "            AND Inizio <  (SELECT   MAX(inizio) FROM CambiDiretti AS CD3))  "
             VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & " )"
             VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & " ORDER BY  valute.Descrizione, CambiDiretti.Inizio"
 
@@ -636,15 +637,14 @@ Partial Friend Class Avvio_Cambi
             ' This is the gap from the locked rate as a percentage of TassoPD, rounded to three
             ' decimals. For example, TassoPD 1.10 and InforEuro 1.0945 give (0.0055 / 1.10) * 100
             ' = 0.500.
-            VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & " , ROUND(((TassoPD - InforEuro) / TassoPD)*100, 3) AS Scostamento"
+            VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & " , ROUND(((TassoPD - InforEuro) / NULLIF(TassoPD, 0))*100, 3) AS Scostamento"
             VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & " , Definito"
             VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & " , IdValuta"
             VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & " , IdProgettoRendiconto"
             VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & " FROM   TassoPbBloccato"
             ' Rows whose gap rounds to 0.000 are hidden. For example, 1.10 against 1.099995 gives
-            ' about 0.00045 and is dropped. A TassoPD of 0 makes the division fail, so the handler
-            ' at errore1 reports it.
-            VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & " WHERE ROUND(((TassoPD - InforEuro) / TassoPD)*100, 3)<>0"
+            ' about 0.00045 and is dropped. A TassoPD of 0 gives no gap, so that row is left out.
+            VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & " WHERE ROUND(((TassoPD - InforEuro) / NULLIF(TassoPD, 0))*100, 3)<>0"
             VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & " ORDER BY"
             VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & "  Project"
             VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & " , Curr"
