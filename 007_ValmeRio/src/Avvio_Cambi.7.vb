@@ -7,8 +7,8 @@ Partial Friend Class Avvio_Cambi
     Inherits System.Windows.Forms.Form
 
     Private Sub DataGridCambi_KeyUp(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles DataGridCambi.KeyUp
-        ' All errors in this handler are ignored, and execution continues with the next statement.
-        On Error Resume Next
+        ' Errors in this handler show a message and stop the handler, so the grid is not reloaded.
+        On Error GoTo L0
 
         If DataGridCambi Is Nothing Then
             Exit Sub
@@ -32,6 +32,7 @@ Partial Friend Class Avvio_Cambi
             Next
 
         ElseIf eventArgs.KeyCode = Keys.D Then
+            If DataGridCambi.CurrentRow Is Nothing Then Exit Sub
 
 
             Dim id As Double
@@ -86,6 +87,10 @@ Partial Friend Class Avvio_Cambi
 
         Else
         End If
+        Exit Sub
+L0:
+        MsgBox(Err.Description)
+        SalvaInTxtComando(sql)
     End Sub
 
     ''' <summary>
@@ -480,6 +485,7 @@ L0:
 
             ' The cambiFissi form needs both the project and the report currency of the current
             ' row. If either is empty, no form is opened.
+            If DataGridCambi.CurrentRow Is Nothing Then Exit Sub
             Id_Progetto = DataGridCambi.Rows(DataGridCambi.CurrentRow.Index).Cells("IDProgetto").Value
             Id_Valuta = DataGridCambi.Rows(DataGridCambi.CurrentRow.Index).Cells("IDValutaReport").Value
             If IsNt(Id_Progetto) Then Exit Sub
