@@ -10,8 +10,8 @@ Partial Class Avvio_Cambi
         sql = " SELECT"
 
         sql = sql + vbCrLf + " TitoloBreve"
-        ' Month() is not zero-padded, so March 2024 gives '2024-3' and the text sort puts
-        ' '2024-10' before '2024-2'.
+        ' Month() is not zero-padded, so March 2024 gives '2024-3'. A text sort would put
+        ' '2024-10' before '2024-2', so ORDER BY uses the month as yyyymm instead.
         sql = sql + vbCrLf + " ,CONVERT(nchar(4), DataFattura  , 112)+'-'+CONVERT(nchar(2), Month(DataFattura)  , 112)"
         sql = sql + vbCrLf + " , V2.Descrizione AS Report"
         sql = sql + vbCrLf + " , V.Descrizione AS Curr"
@@ -41,7 +41,7 @@ Partial Class Avvio_Cambi
         sql = sql + vbCrLf + " , PR.IdValutaReport"
         sql = sql + vbCrLf + " ORDER BY "
         sql = sql + vbCrLf + "  TitoloBreve"
-        sql = sql + vbCrLf + " ,CONVERT(nchar(4), DataFattura  , 112)+'-'+CONVERT(nchar(2), Month(DataFattura)  , 112)"
+        sql = sql + vbCrLf + " ,CONVERT(nchar(6), MIN(DataFattura), 112)"
         sql = sql + vbCrLf + " , V2.Descrizione "
         sql = sql + vbCrLf + " , V.Descrizione"
 
