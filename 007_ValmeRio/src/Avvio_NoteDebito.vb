@@ -180,8 +180,12 @@ Partial Friend Class Avvio_NoteDebito
         End If
     End Sub
     Private Sub Command9_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command9.Click
-        ' This opens ElaboraQuotaOng without the AB_Inserisci check that the other calculation
+        ' This opens ElaboraQuotaOng with the same AB_Inserisci check that the other calculation
         ' buttons make.
+        If AbilitazioneUtente.AB_Inserisci = False Then
+            MsgBox(S_NonAutorizzato)
+            Exit Sub
+        End If
         Ripeti = True
         TreatForms.LoadForm("ElaboraQuotaOng", True)
         Me.Hide()
