@@ -394,9 +394,9 @@ ERRORE:
 			' of month 3.
 			Data_Pagamento = DateSerial(Year(rrcd0.Fields("DataStart").Value), Month(rrcd0.Fields("DataStart").Value) + 1, 0)
 			If Not IsNt(rrcd0.Fields("duratacontratto").Value) And Not IsNt(rrcd0.Fields("salario").Value) Then
-				' The loop runs from 2, so duratacontratto = 12 writes 11 month-ends: from the
-				' start month to ten months later. A duration below 2 writes nothing.
-				For i = 2 To rrcd0.Fields("duratacontratto").Value
+				' The loop runs from 1, so duratacontratto = 12 writes 12 month-ends: from the
+				' start month to eleven months later. A duration below 1 writes nothing.
+				For i = 1 To rrcd0.Fields("duratacontratto").Value
 					' The filter on person, site 1, supplier and month-end makes each row an
 					' upsert. An existing row is overwritten rather than duplicated, so rerunning
 					' for the same people does not add rows.
@@ -476,9 +476,9 @@ ERRORE:
 					End With
 					rrcd2.Update()
 					rrcd2.Requery()
-					' This advances to the month-end used by the next iteration. With i = 2 it
+					' This advances to the month-end used by the next iteration. With i = 1 it
 					' gives the end of the month after DataStart.
-					Data_Pagamento = DateSerial(Year(rrcd0.Fields("DataStart").Value), Month(rrcd0.Fields("DataStart").Value) + i, 0)
+					Data_Pagamento = DateSerial(Year(rrcd0.Fields("DataStart").Value), Month(rrcd0.Fields("DataStart").Value) + i + 1, 0)
 				Next
 			End If
 
