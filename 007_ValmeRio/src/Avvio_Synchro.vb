@@ -163,21 +163,18 @@ Friend Class Avvio_Synchro
         CommonDialog1Open.FileName = "CambiInforEuro.Txt"
 
         CommonDialog1Open.Filter = "Text files | CambiInforEuro*.txt"
-        CommonDialog1Open.ShowDialog()
-        If IsNt(CommonDialog1Open.FileName) = False Then ImportazioneInforEuroTxt(CommonDialog1Open.FileName)
+        If CommonDialog1Open.ShowDialog() = System.Windows.Forms.DialogResult.OK AndAlso IsNt(CommonDialog1Open.FileName) = False Then ImportazioneInforEuroTxt(CommonDialog1Open.FileName)
 
 
         CommonDialog1Open.FileName = "CambiUic.Txt"
 
         CommonDialog1Open.Filter = "Text files | *UIC*.txt"
-        CommonDialog1Open.ShowDialog()
-        If IsNt(CommonDialog1Open.FileName) = False Then ImportazioneUICTxt(CommonDialog1Open.FileName)
+        If CommonDialog1Open.ShowDialog() = System.Windows.Forms.DialogResult.OK AndAlso IsNt(CommonDialog1Open.FileName) = False Then ImportazioneUICTxt(CommonDialog1Open.FileName)
 
         CommonDialog1Open.FileName = "CambiUn.Txt"
 
         CommonDialog1Open.Filter = "Text files | *UN.txt"
-        CommonDialog1Open.ShowDialog()
-        If IsNt(CommonDialog1Open.FileName) = False Then ImportazioneUNTxt(CommonDialog1Open.FileName)
+        If CommonDialog1Open.ShowDialog() = System.Windows.Forms.DialogResult.OK AndAlso IsNt(CommonDialog1Open.FileName) = False Then ImportazioneUNTxt(CommonDialog1Open.FileName)
         Apri_SCTemp()
 
         On Error GoTo CheckErr
