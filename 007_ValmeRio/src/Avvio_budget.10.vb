@@ -47,7 +47,7 @@ Partial Friend Class Avvio_budget
         sql = sql & vbCrLf & " ,[IDBilETS] [int] NULL "
         sql = sql & vbCrLf & " ,[IdSedeLocale] int NULL"
         sql = sql & vbCrLf & " )"
-        ' The handler only covers the statements from here up to the On Error Resume Next further
+        ' The handler covers the statements from here on, except the first DROP VIEW further
         ' down.
         On Error GoTo errore
         EseguiSqlComm(sql)
@@ -139,10 +139,11 @@ Partial Friend Class Avvio_budget
         ' delete duplicati 
 
         On Error Resume Next
-        ' From here on, errors are ignored silently. A DROP VIEW that fails because the view does
-        ' not exist yet does no harm, but a failing dedup step also goes unnoticed.
+        ' Errors are ignored only for this DROP VIEW: it fails harmlessly when the view does
+        ' not exist yet.
         sql = "DROP VIEW AIdContoDuplicato "
         cn.Execute(sql)
+        On Error GoTo errore
         sql = "CREATE VIEW AIdContoDuplicato AS ("
         sql = sql & vbCrLf & "SELECT     "
         sql = sql & vbCrLf & "tempConti" & NomePc & ".IdProgetto"
@@ -269,7 +270,10 @@ Resume Next
         End If
         Me.Cursor = System.Windows.Forms.Cursors.AppStarting
         ' For this project id the rebuild is skipped.
-        If Id_Progetto = 10000001 Then Exit Sub
+        If Id_Progetto = 10000001 Then
+            Me.Cursor = System.Windows.Forms.Cursors.Default
+            Exit Sub
+        End If
         Call Aggiorna_piano_dei_conti()
         Me.Cursor = System.Windows.Forms.Cursors.Default
 
