@@ -277,14 +277,14 @@ Partial Friend Class Avvio_budget
                 rsTitoli.Fields("T3").Value = stringa3
 
 
-                If IsDBNull(rsTitoli.Fields("dt4").Value) Then
-                    rsTitoli.Fields("dt4").Value = rsTitoli.Fields("Titolo").Value
+                If IsDBNull(rsTitoli.Fields("dt3").Value) Then
+                    rsTitoli.Fields("dt3").Value = rsTitoli.Fields("Titolo").Value
                 End If
                 rsTitoli.Update()
                 If IsNt(i) Then GoTo jump
-                If IsDBNull(rsTitoli.Fields("dt3").Value) Then
+                If IsDBNull(rsTitoli.Fields("dt4").Value) Then
 
-                    rsTitoli.Fields("DT3").Value = rsTitoli.Fields("titolo").Value
+                    rsTitoli.Fields("DT4").Value = rsTitoli.Fields("titolo").Value
                 End If
 
                 startdt = i
