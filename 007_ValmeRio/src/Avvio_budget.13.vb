@@ -153,6 +153,7 @@ Avert2:
 
         Exit Sub
 errore:
+        MsgBox(Err.Description)
         Resume Next
     End Sub
 
