@@ -312,7 +312,7 @@ L2:
 
                 rrcd1.Fields("BudgetProposal").Value = rrcd0.Fields("BudgetProposal").Value
 
-                rrcd1.Fields("BudgetApproved").Value = rrcd0.Fields("BudgetApproved").Value
+                If Not IsNumeric(rrcd0.Fields("BudgetApproved").Value) Then rrcd1.Fields("BudgetApproved").Value = 0 Else rrcd1.Fields("BudgetApproved").Value = rrcd0.Fields("BudgetApproved").Value
 
                 rrcd1.Fields("BudgetRevised1").Value = rrcd0.Fields("BudgetRevised1").Value
                 rrcd1.Fields("Revision1").Value = rrcd0.Fields("Revision1").Value
