@@ -62,7 +62,7 @@ Partial Friend Class Avvio_budget
 		Risposta = MsgBox(S_Q_ImportBK, MsgBoxStyle.YesNo)
 
 		If Risposta = MsgBoxResult.Yes Then
-			On Error GoTo ERRORE
+			On Error GoTo ERRORE2
 ERRORE: 
 			' This applies to every project, not only this one. Copied rows then carry
 			' ReportLocked as 0 rather than NULL.
