@@ -96,6 +96,8 @@ Partial Friend Class Avvio_budget
 		TblOutput = "Select * from TmpRevision" & NomePc
 		rrcd1.Open(TblOutput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 		rrcd0.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+		' The steps below count up to 10000.
+		ProgressBar1.Maximum = 10000
 		ProgressBar1.Visible = True
 		' MoveLast is called before RecordCount so the keyset cursor reports the full count.
 		rrcd0.MoveLast()
@@ -186,12 +188,11 @@ Partial Friend Class Avvio_budget
 				ProgressBar1.Value = 10000
 			Else
 				Passo_attuale = Passo_attuale + Passi
-				' Once the running total passes 100 it jumps to 10000. With a step of 50, the
-				' third row already reaches that value.
-				If Passo_attuale > 100 Then
+				' Once the running total passes 10000 it is held at 10000.
+				If Passo_attuale > 10000 Then
 					Passo_attuale = 10000
 				End If
-				If Passo_attuale > 100 Then
+				If Passo_attuale > 10000 Then
 					Passo_attuale = 10000
 				End If
 				ProgressBar1.Value = Passo_attuale
