@@ -24,15 +24,16 @@ Partial Class Avvio_budget
         PreparaBudgetXls(ImportoBudget)
         Close_rrcd()
 
-        ' From here on, any runtime error shows its description and execution goes on with the
-        ' next statement. Later steps still run after a failure, including the save and setting
-        ' Ripeti.
+        ' From here on, any runtime error shows its description and stops the export. The save
+        ' and setting Ripeti are skipped after a failure.
         On Error GoTo errGen
         rrcd1.Open("select * from DateReport" & NomePc, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         ' An empty DateReport table stops the export before the workbook is opened.
         If rrcd1.EOF Then
             rrcd1.Close()
+            Me.Cursor = Cursors.Default
+            MsgBox(S_NoRcd)
             Exit Sub
         End If
         Dim InizioEsercizio As Date
@@ -492,14 +493,15 @@ Partial Class Avvio_budget
         Me.Cursor = Cursors.Default
         SalvaXls(NomeFile)
 
-        ' This line is also reached after errors handled by errGen, because the handler resumes at
-        ' the next statement.
+        ' This line is reached only when no error was handled by errGen.
         Ripeti = True
         Exit Sub
-' Shows the error and resumes right after the failing statement. The export is not aborted.
+' Shows the error and stops the export.
 errGen:
+        Me.Cursor = Cursors.Default
         MsgBox(Err.Description)
-        Resume Next
+        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd1.Close()
+        Exit Sub
 
     End Sub
 End Class
