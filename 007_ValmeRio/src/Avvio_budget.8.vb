@@ -249,8 +249,8 @@ L0:
         DataGrid1.Refresh()
         DataGrid1.ReadOnly = True
 
-        ' These widths follow the nine columns of the query in order, ending with AB.Descrizione
-        ' at index 8.
+        ' These widths follow the nine columns of the form's query in order. AB.Descrizione is the
+        ' last column: index 8 there, index 7 in Command41's query, which has no city.
         DataGrid1.Columns(0).Width = 70
         DataGrid1.Columns(1).Width = 180
         DataGrid1.Columns(2).Width = 90
@@ -260,7 +260,7 @@ L0:
         DataGrid1.Columns(6).Width = 40
         DataGrid1.Columns(7).Width = 30
 
-        DataGrid1.Columns(8).Width = 250
+        DataGrid1.Columns(DataGrid1.Columns.Count - 1).Width = 250
 
         ' Errors are ignored from here, so an empty grid or a saved row index past the end does
         ' not stop the load.
