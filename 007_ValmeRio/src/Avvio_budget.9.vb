@@ -70,9 +70,9 @@ Partial Friend Class Avvio_budget
         ' test.
         sql = sql & vbCrLf & " WHERE  ((SELECT        COUNT(IdTitolo) AS Quanti"
         sql = sql & vbCrLf & "                             FROM            ContiTitoli AS CC"
-        sql = sql & vbCrLf & "                             WHERE        (IdTitolo = C.IdTitolo)) > 1) AND (PR.IdDateProroga > CONVERT(DATETIME, '2022-12-31', 102)) OR"
-        sql = sql & vbCrLf & "                          (PR.IdDateProroga > CONVERT(DATETIME, '2022-12-31', 102)) AND (C.IdTitolo = 0) OR"
-        sql = sql & vbCrLf & "                          (PR.IdDateProroga > CONVERT(DATETIME, '2022-12-31', 102)) AND (C.IdTitolo IS NULL)"
+        sql = sql & vbCrLf & "                             WHERE        (IdTitolo = C.IdTitolo)) > 1) AND (PR.IdDateProroga > " & StringaData(F_DataBilancio()) & ") OR"
+        sql = sql & vbCrLf & "                          (PR.IdDateProroga > " & StringaData(F_DataBilancio()) & ") AND (C.IdTitolo = 0) OR"
+        sql = sql & vbCrLf & "                          (PR.IdDateProroga > " & StringaData(F_DataBilancio()) & ") AND (C.IdTitolo IS NULL)"
         sql = sql & vbCrLf & " GROUP BY C.IdProgetto, PR.TitoloBreve, PR.IdDateStart, PR.IdDateProroga, C.BudgetItem, C.IdTitolo"
         sql = sql & vbCrLf & ")"
 
