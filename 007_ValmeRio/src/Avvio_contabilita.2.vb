@@ -38,8 +38,8 @@ Partial Friend Class Avvio_contabilita
         sql = sql & vbCrLf & " )"
         EseguiSqlComm(sql)
 
-        ' From here every failing statement jumps to L0, which resumes at the next statement, so a
-        ' failure never stops the preparation or reaches the user.
+        ' From here every failing statement jumps to L0, which reports the error and stops the
+        ' preparation.
         On Error GoTo L0
 
         ' A NULL AccontiPagamenti would make nettoinPercipienti - AccontiPagamenti NULL, and the
@@ -56,7 +56,8 @@ Partial Friend Class Avvio_contabilita
 
 
         ' The table name carries NomePc, so each workstation builds its own list. On the first run
-        ' the drop fails, L0 resumes, and the create still runs.
+        ' the drop fails, the error is ignored, and the create still runs.
+        On Error Resume Next
         sql = "drop TABLE [tmpStampaPercipienti" & NomePc & "] "
         EseguiSqlComm(sql)
         sql = "CREATE TABLE [tmpStampaPercipienti" & NomePc & "] ("
@@ -81,6 +82,7 @@ Partial Friend Class Avvio_contabilita
         sql = sql & vbCrLf & " [idAutonumber] int NOT NULL identity(1,1)"
         sql = sql & vbCrLf & " )"
         EseguiSqlComm(sql)
+        On Error GoTo L0
 
         ' Clears the rows if the table survived the drop and the create failed, so stale rows are
         ' never mixed into the new list.
@@ -126,15 +128,15 @@ Partial Friend Class Avvio_contabilita
         sql = sql & vbCrLf & "  PercipientiDettaglio.idPercipienti, "
         ' Gross amount is the sum of deposits minus withdrawals from the detail rows; it stays
         ' NULL for a header with no detail rows, because of the left join.
-        sql = sql & vbCrLf & "  sum(PercipientiDettaglio.eurodepositi-PercipientiDettaglio.europrelievi), "
+        sql = sql & vbCrLf & "  sum(PercipientiDettaglio.ImportoLordo), "
         ' Withholding amount is the sum of ImportoAvere minus importodare from the
         ' percipientiIrpef rows; it is NULL when there are none.
-        sql = sql & vbCrLf & "  sum(percipientiIrpef.ImportoAvere-percipientiirpef.importodare), "
+        sql = sql & vbCrLf & "  sum(percipientiIrpef.ImportoIrpef), "
         sql = sql & vbCrLf & "  PercipientiTesta.IdProgetto"
         sql = sql & vbCrLf & "  FROM PercipientiTesta "
-        sql = sql & vbCrLf & "  left JOIN PercipientiDettaglio "
+        sql = sql & vbCrLf & "  left JOIN (select idPercipienti, sum(eurodepositi-europrelievi) AS ImportoLordo from PercipientiDettaglio group by idPercipienti) PercipientiDettaglio "
         sql = sql & vbCrLf & "  ON  PercipientiTesta.idPercipienti = PercipientiDettaglio.idPercipienti"
-        sql = sql & vbCrLf & "  left JOIN Percipientiirpef "
+        sql = sql & vbCrLf & "  left JOIN (select idPercipienti, sum(ImportoAvere-importodare) AS ImportoIrpef from Percipientiirpef group by idPercipienti) Percipientiirpef "
         sql = sql & vbCrLf & "  ON  PercipientiTesta.idPercipienti = Percipientiirpef.idPercipienti"
 
         ' Every non-aggregated column is grouped. PercipientiDettaglio.idPercipienti is either the
@@ -176,7 +178,7 @@ Partial Friend Class Avvio_contabilita
         Else
             rrcd1.MoveFirst()
             Do While Not rrcd1.EOF
-                rrcd1.Fields("ImportoLordo").Value = rrcd1.Fields("ImportoLordo").Value * -1
+                If Not IsDBNull(rrcd1.Fields("ImportoLordo").Value) Then rrcd1.Fields("ImportoLordo").Value = rrcd1.Fields("ImportoLordo").Value * -1
 
 
                 ' Each changed row is written back before the cursor moves on.
@@ -192,10 +194,12 @@ Partial Friend Class Avvio_contabilita
         Cursor = System.Windows.Forms.Cursors.Default
 
         Exit Sub
-' Resume Next returns to the statement after the one that failed.
+' The error is shown and the preparation stops without opening the payment screen.
 L0:
 
-        Resume Next
+        MsgBox(Err.Description)
+        If rrcd1.State = ObjectStateEnum.adStateOpen Then rrcd1.Close()
+        Cursor = System.Windows.Forms.Cursors.Default
     End Sub
 
     ''' <summary>
@@ -256,7 +260,6 @@ L0:
     End Sub
     Private Sub Command16_Click()
 
-        Cursor = System.Windows.Forms.Cursors.AppStarting
         If AB_Inserisci = False Then
             MsgBox(S_NonAutorizzato())
             Exit Sub
@@ -266,6 +269,7 @@ L0:
             Exit Sub
         End If
 
+        Cursor = System.Windows.Forms.Cursors.AppStarting
         LoadForm("I_Prelievo", True)
         Me.Hide()
         Cursor = System.Windows.Forms.Cursors.Default
