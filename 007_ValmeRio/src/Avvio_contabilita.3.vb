@@ -107,6 +107,7 @@ ReLoop:
 ' This is reached only when the probe open failed. Only a newly created archive gets
 ' AggiungiClusteredSynchro.
 Errori:
+		On Error GoTo -1
 		Label0.Text = "Preparazione dati!!!"
 		CreaArchivio(NomeArchivio, Year(DataArchivia))
 		On Error GoTo errsuSynchro
@@ -346,7 +347,7 @@ errsuSynchro:
 		Dim AnnoSuccessivo As Integer
 		' Only branch 1 keeps TabPage1. Button19 below is disabled for any branch other than 1,
 		' including 0.
-		If Id_SedeGlobale > 1 Then
+		If Id_SedeGlobale <> 1 Then
 			With SSTab1
 				.TabPages.Remove(SSTab1.TabPages("TabPage1"))
 			End With
