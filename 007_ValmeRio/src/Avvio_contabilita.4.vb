@@ -179,7 +179,7 @@ Partial Friend Class Avvio_contabilita
         On Error Resume Next
         ' Column indexes follow the order of the SELECT list, so adding or moving a selected field
         ' shifts every width and header below.
-        DataGrid2.Columns(0).Visible = 180
+        DataGrid2.Columns(0).Width = 180
         DataGrid2.Columns(1).Width = 70
         DataGrid2.Columns(2).Width = 70
         ' Index 3 is FE.DataReport, hidden but still bound and filterable.
