@@ -56,8 +56,9 @@ Partial Friend Class Avvio_contabilita
         EseguiSqlComm(sql)
         EseguiSqlComm("delete from tmpStampaBuste" & NomePc)
 
-        ' CREATE VIEW raises an error when the view already exists. The handler at hell resumes at
-        ' the next statement, so the updates still run.
+        ' CREATE VIEW raises an error when the view already exists. That error is ignored here, so
+        ' the updates still run.
+        On Error Resume Next
         sql = "Create view importolordobustedettaglio as (" &
         "SELECT " &
         "BusteDettaglio.IdBusta, " &
@@ -66,6 +67,7 @@ Partial Friend Class Avvio_contabilita
         " From BusteDettaglio" & vbNewLine &
         " GROUP BY BusteDettaglio.IdBusta, BusteDettaglio.IdProgetto)"
         EseguiSqlComm(sql)
+        On Error GoTo hell
         ' Envelopes with IdValuta 1001 take their advances from EuroPrelievi, and those above 1001
         ' from ImportoPrelievi. Both updates touch only envelopes dated after Id_DataBilancio.
         sql = "Update BusteTesta Set  AccontiPagamenti = " &
@@ -167,7 +169,7 @@ Partial Friend Class Avvio_contabilita
         sql = sql & vbNewLine & " (Select  "
         sql = sql & vbNewLine & " BT.nettoinbusta  As Saldo"
         sql = sql & vbNewLine & " FROM  bustetesta BT "
-        sql = sql & vbNewLine & " WHERE Bt.IdBusta =tmpStampaBuste" & NomePc & ".IdBusta)"
+        sql = sql & vbNewLine & " WHERE Bt.IdBusta =tmpStampaBuste" & NomePc & ".BusteTesta_IdBusta)"
         EseguiSqlComm(sql)
         ' Subtracts payments only where some exist, since subtracting a NULL sum would blank the
         ' balance. For example, net 500 with EuroPrelievi of 120 and 80 gives 300. EuroPrelievi is
@@ -176,11 +178,11 @@ Partial Friend Class Avvio_contabilita
         sql = sql & vbNewLine & " (Select  "
         sql = sql & vbNewLine & " Sum(EuroPrelievi)  As Saldo"
         sql = sql & vbNewLine & " FROM  BusteTestaPagamento BT "
-        sql = sql & vbNewLine & " WHERE Bt.IdBusta =tmpStampaBuste" & NomePc & ".IdBusta)"
+        sql = sql & vbNewLine & " WHERE Bt.IdBusta =tmpStampaBuste" & NomePc & ".BusteTesta_IdBusta)"
         sql = sql & vbNewLine & " WHERE NOT (Select  "
         sql = sql & vbNewLine & " Sum(EuroPrelievi)  As Saldo"
         sql = sql & vbNewLine & " FROM  BusteTestaPagamento BT "
-        sql = sql & vbNewLine & " WHERE Bt.IdBusta =tmpStampaBuste" & NomePc & ".IdBusta) IS NULL"
+        sql = sql & vbNewLine & " WHERE Bt.IdBusta =tmpStampaBuste" & NomePc & ".BusteTesta_IdBusta) IS NULL"
         EseguiSqlComm(sql)
 
         '---togliere segno importi lordi per i versamenti
@@ -189,7 +191,7 @@ Partial Friend Class Avvio_contabilita
         ' recordset.
         rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         Do While Not rrcd1.EOF
-            rrcd1.Fields("ImportoLordo").Value = rrcd1.Fields("ImportoLordo").Value * (-1)
+            If Not IsDBNull(rrcd1.Fields("ImportoLordo").Value) Then rrcd1.Fields("ImportoLordo").Value = rrcd1.Fields("ImportoLordo").Value * (-1)
             Cn_rrcd1Update(rrcd1)
             rrcd1.MoveNext()
         Loop
@@ -202,7 +204,9 @@ Partial Friend Class Avvio_contabilita
         Me.Cursor = System.Windows.Forms.Cursors.Default
         Exit Sub
 hell:
-        Resume Next
+        Me.Cursor = System.Windows.Forms.Cursors.Default
+        MsgBox(Err.Description)
+        If rrcd1.State = ADODB.ObjectStateEnum.adStateOpen Then rrcd1.Close()
 
     End Sub
 End Class
