@@ -23,8 +23,8 @@ Friend Class Avvio_importa
         'apro connessione al db sede
 
 10:
-        ' Label 60 resumes here, so the close, open and drop are retried until the drop runs
-        ' without error.
+        ' An error in the open or drop shows its message and label 70 closes the form without
+        ' retrying.
         On Error Resume Next
         cn_Synchro.Close()
 20:
@@ -32,12 +32,15 @@ Friend Class Avvio_importa
         cn_Synchro.Open(ConnServer)
         ' Drops the temporary sync copy so leaving this screen keeps no restored data behind.
         cn_Synchro.Execute("IF EXISTS (SELECT name FROM master.dbo.sysdatabases WHERE name = N'" & NomeDbSynchro & "') DROP DATABASE [" & NomeDbSynchro & "]")
+70:
+        On Error Resume Next
         cn_Synchro.Close()
         Avvio_Synchro.Visible = True
         Me.Close()
         Exit Sub
 60:
-        Resume 10
+        VB.MsgBox(Err.Description)
+        Resume 70
     End Sub
     Private Sub Command9_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command9.Click
         Dim adoRS As New ADODB.Recordset
@@ -130,6 +133,7 @@ Friend Class Avvio_importa
             VB.MsgBox("An update of data in HQ is Missing!!!!" & vbCrLf & "Data can go lost!!!")
             cn_Synchro.Close()
             Me.Close()
+            Exit Sub
         End If
 
         ' The default makes an empty sede table fail the check below, as if this branch had made
@@ -340,6 +344,7 @@ Friend Class Avvio_importa
         End With
 
         If IsNt(i) Then
+            cn_temp.Close()
             VB.MsgBox("Errore nel Backup")
             Exit Sub
         End If
@@ -405,9 +410,13 @@ Friend Class Avvio_importa
 190:
 
         VB.MsgBox(Err.Description)
-        ' Every error after label 120 shows its message and resumes at label 150, the DROP
-        ' statement, not at the line that failed.
-        Resume 150
+        ' Every error after label 120 shows its message and resumes at label 200, which closes
+        ' the sync connection and ends the procedure.
+        Resume 200
+200:
+        On Error Resume Next
+        cn_Synchro.Close()
+        Cursor = System.Windows.Forms.Cursors.Default
     End Sub
 
 
