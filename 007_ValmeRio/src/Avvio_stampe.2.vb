@@ -28,8 +28,8 @@ START_Again:
         AnnoPrev = Year(Today)
         On Error GoTo 1
         AnnoPrev = InputBox("AnnoPrev :", "Anno Prev da elaborare", Year(Today), 600, 600)
-        ' From here on, runtime errors are skipped and execution goes on with the next statement.
-        On Error Resume Next
+        ' From here on, runtime errors are no longer handled and stop the rebuild.
+        On Error GoTo 0
         ' Empty or non-numeric input asks for the year again.
         If IsNt(AnnoPrev) Then GoTo START_Again
         If IsNumeric(AnnoPrev) = False Then GoTo START_Again
@@ -40,11 +40,14 @@ START_Again:
         ' Nulls are set to zero because one null term makes the sums below null.
         EseguiSqlComm(" update bustedettaglio set EuroDepositi=0 where EuroDepositi is null")
         EseguiSqlComm(" update bustedettaglio set EuroPrelievi=0 where EuroPrelievi is null")
+        EseguiSqlComm(" update bustedettaglio set ImportoDepositi=0 where ImportoDepositi is null")
+        EseguiSqlComm(" update bustedettaglio set ImportoPrelievi=0 where ImportoPrelievi is null")
         EseguiSqlComm(" update bustetesta set NettoInBusta = 0 where NettoInBusta is null ")
         EseguiSqlComm(" update bustetesta set InpsDipendente= 0 where InpsDipendente is null")
         EseguiSqlComm(" update bustetesta set InailDipendente = 0 where InailDipendente is null")
         EseguiSqlComm(" update bustetesta set InpsDatore = 0 where InpsDatore is null")
         EseguiSqlComm(" update bustetesta set InailDatore = 0 where InailDatore is null")
+        EseguiSqlComm(" update bustetesta set AltreTrattenute = 0 where AltreTrattenute is null")
         EseguiSqlComm(" update bustetesta set Oneri0 = 0 where Oneri0 is null")
         EseguiSqlComm(" update bustetesta set OneriOng0 = 0 where OneriOng0 is null")
         EseguiSqlComm(" update bustetesta set Oneri1 = 0 where Oneri1 is null")
@@ -161,7 +164,7 @@ START_Again:
         EseguiSqlComm(Sql)
 
         ProgressBar1.Visible = True
-        ' Each credit row has its CostoProgetto sign flipped, so 250 becomes -250. This runs once
+        ' Each credit row has its CostoValProgetto and CostoEuroProgetto signs flipped, so 250 becomes -250. This runs once
         ' per rebuild because the table was refilled above.
         Sql = "select * from tmpStampaBusteProgetti where tmpStampaBusteProgetti.Debito_Credito = 'Credito'"
         rrcd1.Open(Sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
@@ -171,7 +174,8 @@ START_Again:
         Else
             rrcd1.MoveFirst()
             Do Until rrcd1.EOF
-                rrcd1.Fields("CostoProgetto").Value = rrcd1.Fields("CostoProgetto").Value * -1
+                rrcd1.Fields("CostoValProgetto").Value = rrcd1.Fields("CostoValProgetto").Value * -1
+                rrcd1.Fields("CostoEuroProgetto").Value = rrcd1.Fields("CostoEuroProgetto").Value * -1
                 Cn_rrcd1Update(rrcd1)
                 rrcd1.MoveNext()
             Loop
