@@ -33,8 +33,8 @@ ric:
         AnnoPrev = Year(Now)
         On Error GoTo uscita
         AnnoPrev = InputBox("AnnoPrev :", "Anno Prev da elaborare", Year(Now))
-        ' From here on, a failing statement is skipped and the routine goes on with the next one.
-        On Error Resume Next
+        ' From here on, a failing statement stops the routine and the error goes to the caller.
+        On Error GoTo 0
         ' Re-prompts until the entry is numeric. An error in the prompt line is the only other way
         ' out.
         If IsNt(AnnoPrev) Then
@@ -54,12 +54,15 @@ uscita:
         ' depend on this.
         EseguiSqlComm(" update bustedettaglio set EuroDepositi=0 where EuroDepositi is null")
         EseguiSqlComm(" update bustedettaglio set EuroPrelievi=0 where EuroPrelievi is null")
+        EseguiSqlComm(" update bustedettaglio set ImportoDepositi=0 where ImportoDepositi is null")
+        EseguiSqlComm(" update bustedettaglio set ImportoPrelievi=0 where ImportoPrelievi is null")
 
         EseguiSqlComm(" update bustetesta set NettoInBusta = 0 where NettoInBusta is null ")
         EseguiSqlComm(" update bustetesta set InpsDipendente= 0 where InpsDipendente is null")
         EseguiSqlComm(" update bustetesta set InailDipendente = 0 where InailDipendente is null")
         EseguiSqlComm(" update bustetesta set InpsDatore = 0 where InpsDatore is null")
         EseguiSqlComm(" update bustetesta set InailDatore = 0 where InailDatore is null")
+        EseguiSqlComm(" update bustetesta set AltreTrattenute = 0 where AltreTrattenute is null")
 
         EseguiSqlComm(" update bustetesta set Oneri0 = 0 where Oneri0 is null")
         EseguiSqlComm(" update bustetesta set OneriOng0 = 0 where OneriOng0 is null")
@@ -172,7 +175,8 @@ uscita:
             Do While Not rrcd1.EOF
 
                 'SALVARE SEGNO
-                rrcd1!CostoProgetto = rrcd1!CostoProgetto * -1
+                rrcd1!CostoValProgetto = rrcd1!CostoValProgetto * -1
+                rrcd1!CostoEuroProgetto = rrcd1!CostoEuroProgetto * -1
                 Cn_rrcd1Update(rrcd1)
 
                 rrcd1.MoveNext()
@@ -538,6 +542,7 @@ uscita:
         ' Emptied and refilled on each click, so BusteDapagare always reflects the current
         ' envelopes.
         EseguiSqlComm("delete from tmpStampaBuste")
+        EseguiSqlComm(" update bustetesta set Accontipagamenti = 0 where Accontipagamenti is null")
 
         TblInput = "INSERT INTO tmpStampaBuste ( IDContatto, Debito_Credito, Debito_CreditoConguaglio, DataBusta, "
         TblInput = TblInput & "DataPagamento, IdValuta, NumeroTransazione, SaldoBusta, BusteTesta_IdBusta, "
