@@ -188,14 +188,18 @@ Partial Friend Class Avvio_stampe
 	End Sub
 	Private Sub Command82_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command82.Click
 		Me.Cursor = System.Windows.Forms.Cursors.AppStarting
-        ' Any error in the two calls below is skipped, so the cursor is always reset, and a
-        ' failure in E_UpdateDataFattura does not stop the instalment procedure from running.
-        On Error Resume Next
-        ModuliUniversali.E_UpdateDataFattura()
-        ' The procedure name is built from the current accounting name, e.g. "Sp_Rate_" & "Main"
-        ' gives "Sp_Rate_Main", so each accounting needs its own procedure.
-        ModuliUniversali.EseguiSqlComm("Sp_Rate_" & VariabiliComuni.NomeContabilità)
-        Me.Cursor = System.Windows.Forms.Cursors.Default
+        ' A failing instalment procedure is shown to the user, and the cursor is always reset.
+        ' E_UpdateDataFattura passes over its own errors.
+        Try
+            ModuliUniversali.E_UpdateDataFattura()
+            ' The procedure name is built from the current accounting name, e.g. "Sp_Rate_" & "Main"
+            ' gives "Sp_Rate_Main", so each accounting needs its own procedure.
+            ModuliUniversali.cn.Execute("Sp_Rate_" & VariabiliComuni.NomeContabilità)
+        Catch ex As Exception
+            MsgBox(ex.Message)
+        Finally
+            Me.Cursor = System.Windows.Forms.Cursors.Default
+        End Try
     End Sub
 	Private Sub MascheraAttivata(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Me.Activated
 		' The grouping flags are cleared every time the form gains focus, including when it is
