@@ -63,9 +63,16 @@ Partial Friend Class Avvio_utilities
 		cnn.Close()
 		Cursor = Cursors.AppStarting
 		Kill(NomeFolderTemp & "\" & NomeDataBaseDati)
+		Err.Clear()
 		FileCopy("C:\coge\cogedati\" & NomeDataBaseDati, NomeFolderTemp & "\" & NomeDataBaseDati)
-		CollegaTabelleLinked.RefreshLinks()
+		If Err.Number <> 0 Then
+			MsgBox(Err.Description)
+		Else
+			CollegaTabelleLinked.RefreshLinks()
+		End If
 		Cursor = Cursors.Default
+		MyAcc.Quit()
+		MyAcc = Nothing
 	End Sub
 
 
