@@ -216,6 +216,7 @@ Partial Friend Class Avvio_utilities
                 VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & " where "
                 VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & " datatransazione > " & StringaData(LaDataDef())
                 VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & " and idconto = " & rc.Fields("idconto").Value
+                EseguiSqlComm(VariabiliComuni.sql)
             End If
 
             If Avanza + Passi > ProgressBar1.Maximum Then
