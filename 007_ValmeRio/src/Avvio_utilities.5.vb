@@ -124,7 +124,7 @@ Partial Friend Class Avvio_utilities
         sql = sql & vbCrLf & " , 'Conti'"
         sql = sql & vbCrLf & " From Conti"
         sql = sql & vbCrLf & " Where "
-        sql = sql & vbCrLf & " Not exists (Select BudgetItem  From dizionario D where BudgetItem=Conti.Contoreport and idProgetto = 10000001)"
+        sql = sql & vbCrLf & " Not exists (Select BudgetItem  From dizionario D where BudgetItem=Conti.Contoreport and Nometabella = 'Conti') and idProgetto = 10000001"
         sql = sql & vbCrLf & " and not NomeConto IS NULL"
         cn.Execute(sql)
         ''''''''''''''''''''''''
@@ -242,6 +242,7 @@ Partial Friend Class Avvio_utilities
 AggCont_err:
         MsgBox(Err.Description)
         SalvaInTxtComando(sql)
+        ChiudiRrcd1()
         Exit Sub
         Resume Next
     End Sub
@@ -274,9 +275,8 @@ AggCont_err:
             If IsNt(MyXl.Application.Cells(VariabiliComuni.i, 3).Value) Then
                 i = i + 1
             Else
-                ' From the first imported row onward, errors no longer reach the handler. A
-                ' failing assignment or update is passed over and the loop goes on.
-                On Error Resume Next
+                ' A failing assignment or update stops the import through the handler.
+                On Error GoTo ImportaRighe2015_err
                 rrcd1.AddNew()
                 With rrcd1
                     ' Ids and amounts start at zero so that a blank cell leaves zero instead of
@@ -324,6 +324,7 @@ AggCont_err:
         Exit Sub
 ImportaRighe2015_err:
         MsgBox(Err.Description)
+        ChiudiRrcd1()
         Exit Sub
         Resume Next
     End Sub
@@ -386,7 +387,15 @@ ImportaRighe2015_err:
         Exit Sub
 ImportaRighe2015_err:
         MsgBox(Err.Description)
+        ChiudiRrcd1()
         Exit Sub
         Resume Next
+    End Sub
+
+    Private Sub ChiudiRrcd1()
+        If (rrcd1.State And ObjectStateEnum.adStateOpen) <> 0 Then
+            If rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
     End Sub
 End Class
