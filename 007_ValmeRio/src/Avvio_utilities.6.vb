@@ -8,7 +8,7 @@ Partial Friend Class Avvio_utilities
     Inherits System.Windows.Forms.Form
 
     Private Sub Button3_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button3.Click
-        ' Errors are ignored up to the first project update, so DROP does not stop the run when
+        ' Errors are ignored for the DROP, so it does not stop the run when
         ' this workstation's table does not exist yet.
         On Error Resume Next
         ' The NomePc suffix gives each workstation its own staging table, so imports on different
@@ -16,6 +16,7 @@ Partial Friend Class Avvio_utilities
         sql = "DROP TABLE ImportaDaXlsMe" & NomePc
 
         cn.Execute(sql)
+        On Error GoTo erroreimport
 
 
         sql = "CREATE TABLE ImportaDaXlsMe" & NomePc & " ("
@@ -111,10 +112,10 @@ Partial Friend Class Avvio_utilities
         sql = "UPDATE ImportaDaXlsMe" & NomePc & " set idprogetto = (Select id from CollegamentoProgettiXls where titoloBreveXls = ImportaDaXlsMe" & NomePc & ".progetto) where not progetto is null"
         cn.Execute(sql)
 
-        ' This covers every row with a project, so its result replaces the one above, including
-        ' NULL when no title matches. If more than one title matches, the whole statement fails
-        ' and is skipped.
-        sql = "UPDATE ImportaDaXlsMe" & NomePc & " set idprogetto = (Select id from Progetti where titoloBreve like ImportaDaXlsMe" & NomePc & ".progetto) where not progetto is null "
+        ' This covers every row with a project, so its result replaces the one above; a row whose
+        ' project matches no title keeps the match above. If more than one title matches, the whole
+        ' statement fails and is skipped.
+        sql = "UPDATE ImportaDaXlsMe" & NomePc & " set idprogetto = isnull((Select id from Progetti where titoloBreve like ImportaDaXlsMe" & NomePc & ".progetto), idprogetto) where not progetto is null "
         cn.Execute(sql)
 
         sql = "select idprogetto, progetto from ImportaDaXlsMe" & NomePc & " where idprogetto = 0 or idprogetto is null group by idprogetto, progetto"
@@ -124,8 +125,12 @@ Partial Friend Class Avvio_utilities
             sql = "select id from progetti where titolobreve like '" & Controlla_Likestringa(rrcd1!progetto) & "%'"
             rrcd2.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
             If Not rrcd2.EOF Then
-                rrcd1!idprogetto = rrcd2!id
-                rrcd1.Update()
+                Dim cmdProgetto As New ADODB.Command
+                cmdProgetto.ActiveConnection = cn
+                cmdProgetto.CommandText = "UPDATE ImportaDaXlsMe" & NomePc & " set idprogetto = ? where progetto = ? and (idprogetto = 0 or idprogetto is null)"
+                cmdProgetto.Parameters.Append(cmdProgetto.CreateParameter("idprogetto", DataTypeEnum.adDouble, ParameterDirectionEnum.adParamInput, , rrcd2.Fields("id").Value))
+                cmdProgetto.Parameters.Append(cmdProgetto.CreateParameter("progetto", DataTypeEnum.adVarWChar, ParameterDirectionEnum.adParamInput, 25, rrcd1.Fields("progetto").Value))
+                cmdProgetto.Execute()
             End If
             rrcd2.Close()
             rrcd1.MoveNext()
@@ -193,6 +198,11 @@ Partial Friend Class Avvio_utilities
         Me.Hide()
         Exit Sub
 
+erroreimport:
+        MsgBox(Err.Description)
+        If rrcd0.State = ObjectStateEnum.adStateOpen Then rrcd0.Close()
+        If rrcd1.State = ObjectStateEnum.adStateOpen Then rrcd1.Close()
+        Exit Sub
 erroreupdate:
         ' Execution resumes after the failing statement, leaving its update undone.
         Resume Next
