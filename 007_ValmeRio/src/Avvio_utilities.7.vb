@@ -20,6 +20,7 @@ Partial Class Avvio_utilities
         sql = "DROP TABLE ImportaDaXlsMe" & NomePc
 
         cn.Execute(sql)
+        On Error GoTo 0
 
         sql = "CREATE TABLE ImportaDaXlsMe" & NomePc & " ("
         sql = sql & vbCrLf & _
@@ -153,9 +154,9 @@ Partial Class Avvio_utilities
 
         cn.Execute(sql)
 
-        ' This overwrites the previous match for every row with a project. If any subquery returns
+        ' This overwrites the previous match for every row whose project matches a short title. If any subquery returns
         ' more than one row, SQL Server rejects the whole statement, and the earlier result stays.
-        sql = " UPDATE ImportaDaXlsMe" & NomePc & " set idprogetto = (Select id from Progetti where titoloBreve like ImportaDaXlsMe" & NomePc & ".progetto) where not progetto is null "
+        sql = " UPDATE ImportaDaXlsMe" & NomePc & " set idprogetto = isnull((Select id from Progetti where titoloBreve like ImportaDaXlsMe" & NomePc & ".progetto), idprogetto) where not progetto is null "
 
         cn.Execute(sql)
 
@@ -169,8 +170,12 @@ Partial Class Avvio_utilities
                 sql = "select id from progetti where titolobreve like '" & Controlla_Likestringa(.Fields("progetto").Value) & "%'"
                 rrcd2.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
                 If rrcd2.EOF = False Then
-                    .Fields("idprogetto").Value = rrcd2.Fields("id").Value
-                    .Update()
+                    Dim cmdProgetto As New ADODB.Command
+                    cmdProgetto.ActiveConnection = cn
+                    cmdProgetto.CommandText = "update ImportaDaXlsMe" & NomePc & " set idprogetto = ? where (idprogetto = 0 or idprogetto is null) and progetto = ?"
+                    cmdProgetto.Parameters.Append(cmdProgetto.CreateParameter("idprogetto", DataTypeEnum.adDouble, ParameterDirectionEnum.adParamInput, , rrcd2.Fields("id").Value))
+                    cmdProgetto.Parameters.Append(cmdProgetto.CreateParameter("progetto", DataTypeEnum.adVarWChar, ParameterDirectionEnum.adParamInput, 25, .Fields("progetto").Value))
+                    cmdProgetto.Execute()
                 End If
                 rrcd2.Close()
                 .MoveNext()
@@ -216,12 +221,12 @@ Partial Class Avvio_utilities
         ' As a fallback, contacts are matched on their Badge column, only for rows still
         ' unresolved.
         sql = "UPDATE ImportaDaXlsMe" & NomePc & _
-        " set idContatto  = (Select   idcontatto   from Contatti where Badge like ImportaDaXlsMe" & NomePc & _
+        " set idContatto  = (Select   max(idcontatto)   from Contatti where Badge like ImportaDaXlsMe" & NomePc & _
         ".Badge) where not Badge is null AND idContatto IS NULL"
         cn.Execute(sql)
 
         sql = "UPDATE ImportaDaXlsMe" & NomePc & _
-        " set idContattoCp = (Select   idcontatto  from Contatti where Badge like ImportaDaXlsMe" & NomePc & _
+        " set idContattoCp = (Select   max(idcontatto)  from Contatti where Badge like ImportaDaXlsMe" & NomePc & _
         ".BadgeCp) where not BadgeCp is null AND idContattoCp IS NULL"
         cn.Execute(sql)
 
