@@ -7,7 +7,7 @@ Imports Microsoft.Win32
 Module BackupDatabase
 
     Public Sub BackupDBLoco(ByRef Nome_DBOr As String, ByRef NomeDbDest As String)
-        On Error Resume Next
+        On Error GoTo Errore
         Dim verofalso As Boolean
         Dim nfile As String
         Dim NomeFileBck As String
