@@ -23,8 +23,10 @@ Friend Class Banche
 	Private C_Valuta As Double
 	Dim pos As Double
 	Dim ITA As Boolean
+	Dim SalvataggioFallito As Boolean
 	Private Sub Salvataggio()
 		On Error Resume Next
+		SalvataggioFallito = False
 		If IsNothing.IsNt(C_Conto) Then Exit Sub
 		
 		' Updates the first BancheSedi row of the account, or adds one if there is none. Under On
@@ -58,7 +60,13 @@ Friend Class Banche
             Else
                 .Fields("ContoAnticipi").Value = 0
             End If
+            Err.Clear()
             .Update()
+            If Err.Number <> 0 Then
+                SalvataggioFallito = True
+                MsgBox(Err.Description)
+                If .EditMode <> EditModeEnum.adEditNone Then .CancelUpdate()
+            End If
 			.Close()
 		End With
 		On Error Resume Next
@@ -79,7 +87,7 @@ Friend Class Banche
 		ITA = False
 		' ITA is set only for accounts whose group code ends in ".1". It enables the IBAN split in
 		' Iban_KeyPress.
-		If IsNothing.IsNt(DataGrid1.Rows.Item(DataGrid1.CurrentRow.Index).Cells.Item("IdGruppi").Value) Like "*.1" Then ITA = True
+		If Not IsNothing.IsNt(DataGrid1.Rows.Item(DataGrid1.CurrentRow.Index).Cells.Item("IdGruppi").Value) AndAlso DataGrid1.Rows.Item(DataGrid1.CurrentRow.Index).Cells.Item("IdGruppi").Value Like "*.1" Then ITA = True
 		Banca.Text = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells.Item("NomeConto").Value
         CheckBox1.CheckState = CheckState.Unchecked
         Dim Acc As Boolean = False
@@ -89,13 +97,13 @@ Friend Class Banche
 		DataCombo2.Text = CaricaValore("progetti", "titolobreve", "id", C_Progetto)
 		DataCombo3.Text = CaricaValore("elencosedi", "città", "idsede", C_Sede)
 		DataCombo4.Text = CaricaValore("valute", "descrizione", "id", C_Valuta)
-		Abi.Text = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells.Item("Abi").Value
-		Cab.Text = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells.Item("Cab").Value
-		Cin.Text = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells.Item("Cin").Value
-		Ccorrente.Text = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells.Item("ccorrente").Value
-        Banca.Text = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells.Item("NomeConto, ").Value
-        Iban.Text = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells.Item("IBAN").Value
-        Swift.Text = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells.Item("Swift").Value
+		Abi.Text = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells.Item("Abi").Value & ""
+		Cab.Text = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells.Item("Cab").Value & ""
+		Cin.Text = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells.Item("Cin").Value & ""
+		Ccorrente.Text = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells.Item("ccorrente").Value & ""
+        Banca.Text = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells.Item("NomeConto").Value & ""
+        Iban.Text = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells.Item("IBAN").Value & ""
+        Swift.Text = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells.Item("Swift").Value & ""
         ' The holder is not among the grid columns, so it is read again from BancheSedi.
         Intestatario.Text = CaricaValore("BancheSedi", "Intestatario", "IdConto", C_Conto)
 	End Sub
@@ -319,6 +327,7 @@ Friend Class Banche
         ' is then cleared and the grid reloads unfiltered.
         If Not IsNothing.IsNt(C_Valuta) And Not IsNothing.IsNt(C_Conto) And Not IsNothing.IsNt(C_Sede) Then
             Salvataggio()
+            If SalvataggioFallito Then Exit Sub
             Azzera()
             Ridimensiona()
             DataCombo1.Focus()
@@ -330,6 +339,7 @@ Friend Class Banche
 			e.Handled = True
 			If Not IsNothing.IsNt(C_Valuta) And Not IsNothing.IsNt(C_Conto) And Not IsNothing.IsNt(C_Sede) Then
                 Salvataggio()
+                If SalvataggioFallito Then Exit Sub
                 Azzera()
                 Ridimensiona()
             End If
@@ -740,6 +750,7 @@ Friend Class Banche
         PosStart1 = DataGrid1.FirstDisplayedScrollingRowIndex : Posdgv1 = DataGrid1.CurrentRow.Index
         Dim NomeColonna As String = DataGrid1.Columns(e.ColumnIndex).Name
         Dim Riga As Integer = e.ColumnIndex
+        If UCase(NomeColonna) = "SWIFT" Or UCase(NomeColonna) = "CIN" Then NomeColonna = UCase(NomeColonna)
 
         If NomeColonna = "CCorrente" Or NomeColonna = "Iban" Then
         ElseIf NomeColonna = "SWIFT" Or NomeColonna = "NomeConto" Or NomeColonna = "Intestatario" Then
@@ -809,11 +820,17 @@ Friend Class Banche
                 sql = "Select  " & NomeColonna & " from BancheSedi"
                 sql = sql & vbCrLf & " where  IdBanca=" & DataGrid1.Rows(Posdgv1).Cells("IdBanca").Value
                 Rs.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
-                If Rs.EOF = False Then
-                    Rs.Fields.Item(0).Value = Campo
-                    Rs.Update()
-                End If
-                Rs.Close()
+                Try
+                    If Rs.EOF = False Then
+                        Rs.Fields.Item(0).Value = Campo
+                        Rs.Update()
+                    End If
+                Catch ex As Exception
+                    If Rs.EditMode <> EditModeEnum.adEditNone Then Rs.CancelUpdate()
+                    MsgBox(ex.Message)
+                Finally
+                    Rs.Close()
+                End Try
                 Rs = Nothing
                 PosStart1 = DataGrid1.FirstDisplayedScrollingRowIndex
                 Posdgv1 = 0 : Posdgv1 = DataGrid1.CurrentRow.Index
