@@ -23,6 +23,7 @@ Friend Class BaseContatti
         ' This is reset before every save, so Command2 sees a zero Id_Tipo unless this save
         ' reached the id assignment.
         Id_Tipo = 0
+        On Error GoTo resume_no
         If Not IsNt(C_Autonumber) Then
             ' ADODB cursor 1 and lock 2 are keyset and pessimistic, so the recordset can be edited
             ' and then written back with Update.
@@ -43,9 +44,9 @@ Friend Class BaseContatti
             rrcd1.Fields("idtipoanagrafica").Value = Id_Tipo
         End If
         Id_Tipo = rrcd1.Fields("idtipoanagrafica").Value
-        ' Only ids above 19 get the typed description written; rows with lower ids keep the name
+        ' Only ids from 19 up get the typed description written; rows with lower ids keep the name
         ' already stored.
-        If Id_Tipo > 19 Then
+        If Id_Tipo >= 19 Then
             rrcd1.Fields("tipoanagrafe").Value = Descrizione.Text
         End If
         rrcd1.Fields("idconto").Value = C_Conto
@@ -59,6 +60,8 @@ Friend Class BaseContatti
         Ridimensiona()
         Exit Sub
 resume_no:
+        MsgBox(Err.Description)
+        Close_rrcd()
         Errore = True
     End Sub
 
