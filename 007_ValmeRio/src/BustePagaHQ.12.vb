@@ -280,6 +280,6 @@ errore:
         MsgBox(Err.Description)
         SalvaInTxtComando((sql))
 
-        Resume Next
+        Exit Sub
     End Sub
 End Class
