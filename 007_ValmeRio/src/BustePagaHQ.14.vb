@@ -28,17 +28,17 @@ Partial Class BustePagaHQ
             cn.Execute(sql)
         End If
 
-        If IsNt(C_SedeCompetenza) = True Then
+        If IsNt(C_SedeCompetenza) = False Then
             sql = "UPDATE TempLggBusta" & NomePc & " "
             sql = sql & vbCrLf & " SET IdSedeCompetenza = " & C_SedeCompetenza
             cn.Execute(sql)
         End If
-        If IsNt(C_SedeAmm) = True Then
+        If IsNt(C_SedeAmm) = False Then
             sql = "UPDATE TempLggBusta" & NomePc & " "
             sql = sql & vbCrLf & " SET IdSedeAmm = " & C_SedeAmm
             cn.Execute(sql)
         End If
-        If IsNt(C_Valuta) = True Then
+        If IsNt(C_Valuta) = False Then
             sql = "UPDATE TempLggBusta" & NomePc & " "
             sql = sql & vbCrLf & " SET IdValuta = " & C_Valuta
             cn.Execute(sql)
@@ -221,17 +221,17 @@ L0:
             cn.Execute(sql)
         End If
 
-        If IsNt(C_SedeCompetenza) = True Then
+        If IsNt(C_SedeCompetenza) = False Then
             sql = "UPDATE TempLggBusta" & NomePc & " "
             sql = sql & vbCrLf & " SET IdSedeCompetenza = " & C_SedeCompetenza
             cn.Execute(sql)
         End If
-        If IsNt(C_SedeAmm) = True Then
+        If IsNt(C_SedeAmm) = False Then
             sql = "UPDATE TempLggBusta" & NomePc & " "
             sql = sql & vbCrLf & " SET IdSedeAmm = " & C_SedeAmm
             cn.Execute(sql)
         End If
-        If IsNt(C_Valuta) = True Then
+        If IsNt(C_Valuta) = False Then
             sql = "UPDATE TempLggBusta" & NomePc & " "
             sql = sql & vbCrLf & " SET IdValuta = " & C_Valuta
             cn.Execute(sql)
