@@ -253,7 +253,7 @@ ConclusioneCaricaTR:
         Errore = False
 
         If IsNt(N_transizioneRipartita) = False Then
-            If MsgBox(S_AskDistr(), MsgBoxStyle.Critical + MsgBoxStyle.YesNo + MsgBoxStyle.Question) = MsgBoxResult.Yes Then
+            If MsgBox(S_AskDistr(), MsgBoxStyle.YesNo + MsgBoxStyle.Question) = MsgBoxResult.Yes Then
                 LoadForm("m_Ripartisci", True)
             Else
                 Exit Sub
