@@ -306,6 +306,7 @@ Chiudi:
         End Select
     End Sub
     Private Sub DGBustaPaga_DoubleClick(sender As Object, e As EventArgs) Handles DGBustaPaga.DoubleClick
+        If DGBustaPaga.CurrentRow Is Nothing Then Exit Sub
         PosDgv1 = 0
         PosDgv1 = DGBustaPaga.CurrentRow.Index
         PosStart1 = DGBustaPaga.FirstDisplayedScrollingRowIndex
