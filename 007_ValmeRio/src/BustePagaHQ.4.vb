@@ -35,7 +35,7 @@ Partial Class BustePagaHQ
 
         If NomeColonna = "Quantita" Then
 
-            Dim Quantita1 As String = DGBustaPaga.Rows(PosDgv1).Cells(NomeColonna).Value
+            Dim Quantita1 As Object = DGBustaPaga.Rows(PosDgv1).Cells(NomeColonna).Value
             ' Quantita can only be edited on rows whose Ordine is 10, 1 or 2. On any other row the
             ' cell goes back to 0 and nothing is written.
             If Not (DGBustaPaga.Rows(PosDgv1).Cells("Ordine").Value = 10) And Not (DGBustaPaga.Rows(PosDgv1).Cells("Ordine").Value = 1) And Not (DGBustaPaga.Rows(PosDgv1).Cells("Ordine").Value = 2) Then
@@ -86,9 +86,9 @@ Partial Class BustePagaHQ
             '    Se Ë Numrico Allora lo converto in Valuta
             Dim Sstring As String = ""
             Sstring = CStr(DGBustaPaga.Rows(PosDgv1).Cells(NomeColonna).Value)
-            ' Numeric text passes through Decimal for every column, including Description and
-            ' Ref_Nr, so a reference typed as "007" is saved as "7".
-            If IsNumeric(Sstring) Then
+            ' Numeric text passes through Decimal except for Description, Ref_Nr and NrPr, so a
+            ' reference typed as "007" is saved as typed.
+            If IsNumeric(Sstring) And Not (NomeColonna = "Description" Or NomeColonna = "Ref_Nr" Or NomeColonna = "NrPr") Then
                 Dim Importo As Decimal
                 Importo = CDec(Sstring)
                 Sstring = CStr(Importo)
@@ -138,8 +138,8 @@ Partial Class BustePagaHQ
                     rs.Close()
                 End If
 
-                ' From here on, any error in the writes is ignored and execution goes on, so a
-                ' failed open or update does not stop the refresh calls.
+                ' From here on, any error in the writes lets execution go on, and a failed open or
+                ' update is checked before the refresh calls.
                 On Error Resume Next
                 If NomeColonna Like "Description" Then
                     ' Text is cut before trimming: Description to 60 characters, Ref_Nr to 50 and
@@ -199,6 +199,14 @@ Partial Class BustePagaHQ
                     rs.Fields(0).Value = Sstring
                     rs.Update()
                     rs.Close()
+                End If
+
+                If Err.Number <> 0 Then
+                    MsgBox(Err.Description)
+                    Err.Clear()
+                    DGBustaPaga.Rows(PosDgv1).Cells(NomeColonna).Value = SalvaValore
+                    SalvaValore = ""
+                    Exit Sub
                 End If
 
                 ' This runs after the write, so the lines, layout and balance show the stored
