@@ -122,7 +122,7 @@ Partial Friend Class BustePagaHQ
                     End If
                     sql = sql & vbCrLf & " )"
                     sql = sql & vbCrLf & " and NOT EXISTS(SELECT IdConto FROM tipoanagrafica where idconto = conti.idConto)"
-                    sql = sql & vbCrLf & " AND NOT IdGruppi = 'C.IV.%'"
+                    sql = sql & vbCrLf & " AND NOT IdGruppi LIKE 'C.IV.%'"
                     sql = sql & vbCrLf & " AND idMastro between 2 and 4"
                     sql = sql & vbCrLf & " AND (NomeConto like '%" & Filtro & "%'"
                     sql = sql & vbCrLf & "       OR ContoReport like '%" & Filtro & "%')"
@@ -142,7 +142,7 @@ Partial Friend Class BustePagaHQ
                     End If
                     sql = sql & vbCrLf & " )"
                     sql = sql & vbCrLf & " and NOT EXISTS(SELECT IdConto FROM tipoanagrafica where idconto = conti.idConto)"
-                    sql = sql & vbCrLf & " AND NOT IdGruppi = 'C.IV.%'"
+                    sql = sql & vbCrLf & " AND NOT IdGruppi LIKE 'C.IV.%'"
                     sql = sql & vbCrLf & " AND idMastro between 2 and 4"
                     sql = sql & vbCrLf & " AND (NomeConto like '%" & Filtro & "%'"
                     sql = sql & vbCrLf & "       OR ContoReport like '%" & Filtro & "%')"
@@ -163,7 +163,7 @@ Partial Friend Class BustePagaHQ
                     End If
                     sql = sql & vbCrLf & " )"
                     sql = sql & vbCrLf & " and NOT EXISTS(SELECT IdConto FROM tipoanagrafica where idconto = conti.idConto)"
-                    sql = sql & vbCrLf & " AND NOT IdGruppi = 'C.IV.%'"
+                    sql = sql & vbCrLf & " AND NOT IdGruppi LIKE 'C.IV.%'"
                     sql = sql & vbCrLf & " AND idMastro between 2 and 4"
                     sql = sql & vbCrLf & " AND (NomeConto like '%" & Filtro & "%'"
                     sql = sql & vbCrLf & "       OR ContoReport like '%" & Filtro & "%')"
@@ -185,7 +185,7 @@ Partial Friend Class BustePagaHQ
 
                     sql = sql & vbCrLf & " )"
                     sql = sql & vbCrLf & " and NOT EXISTS(SELECT IdConto FROM tipoanagrafica where idconto = conti.idConto)"
-                    sql = sql & vbCrLf & " AND NOT IdGruppi = 'C.IV.%'"
+                    sql = sql & vbCrLf & " AND NOT IdGruppi LIKE 'C.IV.%'"
                     sql = sql & vbCrLf & " AND idMastro between 2 and 4"
                     sql = sql & vbCrLf & " AND (NomeConto like '%" & Filtro & "%'"
                     sql = sql & vbCrLf & "       OR ContoReport like '%" & Filtro & "%')"
@@ -336,6 +336,7 @@ Partial Friend Class BustePagaHQ
                     sql = sql & vbCrLf & " SET IdConto = " & C_Conto
                     sql = sql & vbCrLf & " Where IdTransazione =" & C_riga
                     cn.Execute(sql)
+                    AggiornaBLines()
 
                     If ValutaIdeale.F_UsaContatto(C_Conto) = True Then
                         DcCreditore.Focus()
