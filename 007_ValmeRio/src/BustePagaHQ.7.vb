@@ -94,10 +94,10 @@ Partial Friend Class BustePagaHQ
 				sql = sql & vbCrLf & " , IdSede =" & Id_SedeGlobale
 				cn.Execute(sql)
 
-				' ValoreCambio is an Integer, so the rate is rounded when stored and again after
-				' dividing by 100. For example, 123456 gives 1234.56, which is stored as 1235.
-				' Because it is an Integer, its text in the SQL never contains a decimal comma.
-				Dim ValoreCambio As Integer
+				' ValoreCambio is a Double, so the rate keeps its decimals after dividing by 100.
+				' For example, 123456 gives 1234.56. It is written into the SQL with the invariant
+				' culture, so its text never contains a decimal comma.
+				Dim ValoreCambio As Double
 				Dim C_Cambio As String
 				' For currency 1001 the amounts are copied unchanged. Every other currency is
 				' converted with the rate for the payslip date.
@@ -114,8 +114,8 @@ Partial Friend Class BustePagaHQ
 					sql = "UPDATE TempLggBusta" & NomePc
 					' Example: ImportoDepositi 500 with ValoreCambio 1235 gives
 					' ROUND(500*10000/1235,2) = 4048.58.
-					sql = sql & vbCrLf & " SET EuroDepositi=ROUND(ImportoDepositi*10000/" & ValoreCambio & ",2)"
-					sql = sql & vbCrLf & " , EuroPrelievi=ROUND(ImportoPrelievi*10000/" & ValoreCambio & ",2)"
+					sql = sql & vbCrLf & " SET EuroDepositi=ROUND(ImportoDepositi*10000/" & ValoreCambio.ToString(System.Globalization.CultureInfo.InvariantCulture) & ",2)"
+					sql = sql & vbCrLf & " , EuroPrelievi=ROUND(ImportoPrelievi*10000/" & ValoreCambio.ToString(System.Globalization.CultureInfo.InvariantCulture) & ",2)"
 					cn.Execute(sql)
 				End If
 
