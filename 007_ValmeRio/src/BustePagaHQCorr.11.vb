@@ -30,17 +30,17 @@ Partial Class BustePagaHQCorr
             sql = sql & vbCrLf & " SET IdProgettoRendiconto = " & C_ProgettoRendiconto
             cn.Execute(sql)
         End If
-        If IsNt(C_SedeCompetenza) Then
+        If Not IsNt(C_SedeCompetenza) Then
             sql = "UPDATE TempLggBusta" & NomePc & " "
             sql = sql & vbCrLf & " SET IdSedeCompetenza = " & C_SedeCompetenza
             cn.Execute(sql)
         End If
-        If IsNt(C_SedeAmm) Then
+        If Not IsNt(C_SedeAmm) Then
             sql = "UPDATE TempLggBusta" & NomePc & " "
             sql = sql & vbCrLf & " SET IdSedeAmm = " & C_SedeAmm
             cn.Execute(sql)
         End If
-        If IsNt(C_Valuta) Then
+        If Not IsNt(C_Valuta) Then
             sql = "UPDATE TempLggBusta" & NomePc & " "
             sql = sql & vbCrLf & " SET IdValuta = " & C_Valuta
             cn.Execute(sql)
@@ -146,17 +146,17 @@ Partial Class BustePagaHQCorr
             sql = sql & vbCrLf & " SET IdProgettoRendiconto = " & C_ProgettoRendiconto
             cn.Execute(sql)
         End If
-        If IsNt(C_SedeCompetenza) Then
+        If Not IsNt(C_SedeCompetenza) Then
             sql = "UPDATE TempLggBusta" & NomePc & " "
             sql = sql & vbCrLf & " SET IdSedeCompetenza = " & C_SedeCompetenza
             cn.Execute(sql)
         End If
-        If IsNt(C_SedeAmm) Then
+        If Not IsNt(C_SedeAmm) Then
             sql = "UPDATE TempLggBusta" & NomePc & " "
             sql = sql & vbCrLf & " SET IdSedeAmm = " & C_SedeAmm
             cn.Execute(sql)
         End If
-        If IsNt(C_Valuta) Then
+        If Not IsNt(C_Valuta) Then
             sql = "UPDATE TempLggBusta" & NomePc & " "
             sql = sql & vbCrLf & " SET IdValuta = " & C_Valuta
             cn.Execute(sql)
