@@ -536,17 +536,6 @@ Partial Friend Class BustePagaHQCorr
         End If
 
 
-        'ASSEGNA CONTO E IDGRUPPO
-        sql = "UPDATE TempLggBusta" & NomePc
-        ' Replaces the account with the one of the contact's anagrafica type. Rows with IdContatto
-        ' 0, which all template rows have, keep the template account. A contact with no match sets
-        ' IdConto to NULL.
-        sql = sql + vbNewLine + " SET IdConto = "
-        sql = sql + vbNewLine + " (SELECT   T.IDConto FROM   contatti C INNER JOIN tipoanagrafica T ON C.IdTipoAnagrafica = T.IdTipoAnagrafica "
-        sql = sql + vbNewLine + "                         where C.IdContatto =TempLggBusta" & NomePc & ".idcontatto)"
-        sql = sql + vbNewLine + "WHERE IdContatto >0"
-        cn.Execute(sql)
-
         sql = "UPDATE TempLggBusta" & NomePc & " "
         ' Runs before the saved lines are copied, so only template rows are forced to IdProg 1.
         ' The totals below match on IdProg and read only saved lines with IdProg 1.
@@ -655,6 +644,17 @@ Partial Friend Class BustePagaHQCorr
         ' moving them to C_Contatto.
         sql = sql + vbNewLine + "SET IdContatto=" & C_Contatto
         sql = sql + vbNewLine + " WHERE IdContatto > 0"
+        cn.Execute(sql)
+
+        'ASSEGNA CONTO E IDGRUPPO
+        sql = "UPDATE TempLggBusta" & NomePc
+        ' Replaces the account with the one of the contact's anagrafica type. Rows with IdContatto
+        ' 0, which all template rows have, keep the template account. A contact with no match sets
+        ' IdConto to NULL.
+        sql = sql + vbNewLine + " SET IdConto = "
+        sql = sql + vbNewLine + " (SELECT   T.IDConto FROM   contatti C INNER JOIN tipoanagrafica T ON C.IdTipoAnagrafica = T.IdTipoAnagrafica "
+        sql = sql + vbNewLine + "                         where C.IdContatto =TempLggBusta" & NomePc & ".idcontatto)"
+        sql = sql + vbNewLine + "WHERE IdContatto >0"
         cn.Execute(sql)
 
         sql = "UPDATE TempLggBusta" & NomePc
