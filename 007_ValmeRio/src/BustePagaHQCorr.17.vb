@@ -48,7 +48,7 @@ Partial Class BustePagaHQCorr
 
         Errore = False
         ' The later steps run only if the user answers Yes. A No leaves the slip as it is.
-        If MsgBox(S_AskDistr, MsgBoxStyle.YesNo + MsgBoxStyle.Critical + MsgBoxStyle.Question) = MsgBoxResult.Yes Then
+        If MsgBox(S_AskDistr, MsgBoxStyle.YesNo + MsgBoxStyle.Question) = MsgBoxResult.Yes Then
             If ControllaSeRipartizioni() Then
                 Errore = False
                 ' These globals are reset only on the correction paths, before the correction form
@@ -89,14 +89,15 @@ Partial Class BustePagaHQCorr
 
         ' Each Ordine 1 row's share is its net amount (ImportoDepositi minus ImportoPrelievi)
         ' divided by the net total of all Ordine 1 rows. For example, nets of 300 and 100 give
-        ' 0.75 and 0.25. Rows whose share comes out as zero keep their previous PercOneri.
+        ' 0.75 and 0.25. Rows whose share comes out as zero keep their previous PercOneri, and so
+        ' do all rows while the net total is zero (a new line has no amounts yet).
         sql = "UPDATE TempLggBusta" & NomePc & vbCrLf _
         & "SET PercOneri=" & vbCrLf _
-        & " (ImportoDepositi-ImportoPrelievi)/(SELECT SUM(ImportoDepositi-ImportoPrelievi) FROM TempLggBusta" & NomePc & " TM" & vbCrLf _
-        & "              WHERE Ordine = 1 )" & vbCrLf _
+        & " (ImportoDepositi-ImportoPrelievi)/NULLIF((SELECT SUM(ImportoDepositi-ImportoPrelievi) FROM TempLggBusta" & NomePc & " TM" & vbCrLf _
+        & "              WHERE Ordine = 1 ),0)" & vbCrLf _
         & "Where Ordine = 1" & vbCrLf _
-        & "AND NOT  (ImportoDepositi-ImportoPrelievi)/(SELECT SUM(ImportoDepositi-ImportoPrelievi) FROM TempLggBusta" & NomePc & " TM" & vbCrLf _
-        & "              WHERE Ordine = 1 ) =0"
+        & "AND NOT  (ImportoDepositi-ImportoPrelievi)/NULLIF((SELECT SUM(ImportoDepositi-ImportoPrelievi) FROM TempLggBusta" & NomePc & " TM" & vbCrLf _
+        & "              WHERE Ordine = 1 ),0) =0"
         cn.Execute(sql)
 
         ' Must run after the Ordine 1 shares are set. Each Ordine 2 row copies the share of the
@@ -156,9 +157,10 @@ Partial Class BustePagaHQCorr
         & "NOT Exists (Select IdConto From conti where idconto =TempLggBusta" & NomePc & ".IdConto and IdMastro =4)"
         cn.Execute(sql)
         Exit Sub
-' Logs the failing statement, then resumes at the statement after it, so one failed update does
-' not stop the rest.
+' Shows the error and logs the failing statement, then resumes at the statement after it, so one
+' failed update does not stop the rest.
 L0:
+        MsgBox(Err.Description)
         SalvaInTxtComando(sql)
         Resume Next
     End Sub
