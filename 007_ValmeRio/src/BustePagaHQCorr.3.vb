@@ -55,7 +55,7 @@ Partial Friend Class BustePagaHQCorr
             End If
         End If
 
-        Dim C_quantita As String
+        Dim C_quantita As Object
 
         If C_ind = "Quantita" Then
 
@@ -69,6 +69,7 @@ Partial Friend Class BustePagaHQCorr
             End If
             ' An empty quantity is stored as 1, not left empty.
             If IsNothing.IsNt(C_quantita) = True Then
+                DGBustaPaga.Rows(PosDgv1).Cells(C_ind).Value = 1
                 sql = " Update TempLggBusta" & ApriDbSede.NomePc & " SET " & C_ind & " = 1"
                 sql = sql & vbCrLf & " where  idTransazione=" & DGBustaPaga.Rows(PosDgv1).Cells("idTransazione").Value
                 cn.Execute(sql)
