@@ -118,7 +118,7 @@ Partial Friend Class BustePagaHQCorr
 
                         sql = sql & vbCrLf & " )"
                         sql = sql & vbCrLf & " and NOT EXISTS(SELECT IdConto FROM tipoanagrafica where idconto = conti.idConto)"
-                        sql = sql & vbCrLf & " AND NOT IdGruppi = 'C.IV.%'"
+                        sql = sql & vbCrLf & " AND NOT IdGruppi LIKE 'C.IV.%'"
                         sql = sql & vbCrLf & " AND idMastro between 2 and 4"
                         sql = sql & vbCrLf & " AND (NomeConto like '%" & Replace(BPNDCBItem.Text, "'", "''") & "%'"
                         sql = sql & vbCrLf & "       OR ContoReport like '%" & Replace(BPNDCBItem.Text, "'", "''") & "%')"
@@ -141,7 +141,7 @@ Partial Friend Class BustePagaHQCorr
 
                         sql = sql & vbCrLf & " )"
                         sql = sql & vbCrLf & " and NOT EXISTS(SELECT IdConto FROM tipoanagrafica where idconto = conti.idConto)"
-                        sql = sql & vbCrLf & " AND NOT IdGruppi = 'C.IV.%'"
+                        sql = sql & vbCrLf & " AND NOT IdGruppi LIKE 'C.IV.%'"
                         sql = sql & vbCrLf & " AND idMastro between 2 and 4"
                         sql = sql & vbCrLf & " AND (NomeConto like '%" & Replace(BPNDCBItem.Text, "'", "''") & "%'"
                         sql = sql & vbCrLf & "       OR ContoReport like '%" & Replace(BPNDCBItem.Text, "'", "''") & "%')"
@@ -163,7 +163,7 @@ Partial Friend Class BustePagaHQCorr
 
                         sql = sql & vbCrLf & " )"
                         sql = sql & vbCrLf & " and NOT EXISTS(SELECT IdConto FROM tipoanagrafica where idconto = conti.idConto)"
-                        sql = sql & vbCrLf & " AND NOT IdGruppi = 'C.IV.%'"
+                        sql = sql & vbCrLf & " AND NOT IdGruppi LIKE 'C.IV.%'"
                         sql = sql & vbCrLf & " AND idMastro between 2 and 4"
                         sql = sql & vbCrLf & " AND (NomeConto like '%" & Replace(BPNDCBItem.Text, "'", "''") & "%'"
                         sql = sql & vbCrLf & "       OR ContoReport like '%" & Replace(BPNDCBItem.Text, "'", "''") & "%')"
@@ -184,7 +184,7 @@ Partial Friend Class BustePagaHQCorr
 
                         sql = sql & vbCrLf & " )"
                         sql = sql & vbCrLf & " and NOT EXISTS(SELECT IdConto FROM tipoanagrafica where idconto = conti.idConto)"
-                        sql = sql & vbCrLf & " AND NOT IdGruppi = 'C.IV.%'"
+                        sql = sql & vbCrLf & " AND NOT IdGruppi LIKE 'C.IV.%'"
                         sql = sql & vbCrLf & " AND idMastro between 2 and 4"
                         sql = sql & vbCrLf & " AND (NomeConto like '%" & Replace(BPNDCBItem.Text, "'", "''") & "%'"
                         sql = sql & vbCrLf & "       OR ContoReport like '%" & Replace(BPNDCBItem.Text, "'", "''") & "%')"
@@ -327,6 +327,7 @@ Partial Friend Class BustePagaHQCorr
                     sql = sql & vbCrLf & " Where IdTransazione =" & C_riga
 
                     cn.Execute(sql)
+                    AggiornaBLines()
                     If F_UsaContatto(C_Conto) = True Then
                         DcCreditore.Focus()
                         Exit Sub
