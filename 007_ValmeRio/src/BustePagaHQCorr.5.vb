@@ -5,9 +5,8 @@ Partial Class BustePagaHQCorr
 
     Private Sub BPNDcProgetto_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles BPNDcProgetto.Leave
 
-        ' With On Error Resume Next, a failing lookup or update is skipped and the later steps
-        ' still run, so the temp table can be left partly updated.
-        On Error Resume Next
+        ' A failing lookup or update stops the remaining steps and the error is shown to the user.
+        On Error GoTo ErrHandler
         ' An unset currency defaults to 1001.
         If IsNothing.IsNt(C_Valuta) Then C_Valuta = 1001
 
@@ -16,7 +15,7 @@ Partial Class BustePagaHQCorr
         ' VB's And does not short-circuit, so both tests always run. Only project ids above
         ' 10000001 take the competence office from the project.
         If Not IsNothing.IsNt(C_ProgettoRendiconto) And C_ProgettoRendiconto > 10000001 Then
-            Me.Cursor = Cursors.Default
+            Me.Cursor = Cursors.WaitCursor
             C_SedeCompetenza = Sede_progetto(C_ProgettoRendiconto)
             ' The administrative office is replaced only when it is unset or 1, so an office the
             ' user already chose survives a project change.
@@ -37,11 +36,9 @@ Partial Class BustePagaHQCorr
         Me.BPNComboSede.Text = CaricaValore("elencosedi", "città", "idsede", C_SedeCompetenza)
         Me.BPNDcProgetto.Text = CaricaValore("progetti", "titolobreve", "id", C_ProgettoRendiconto)
 
-        ' These updates have no WHERE clause, so every row of this workstation's TempLggBusta
+        ' This update has no WHERE clause, so every row of this workstation's TempLggBusta
         ' table takes the new project and office ids.
-        cn.Execute("update TempLggBusta" & NomePc & " set IdProgettoRendiconto = " & C_ProgettoRendiconto)
-        cn.Execute("update TempLggBusta" & NomePc & " set idsedeCompetenza = " & C_SedeCompetenza)
-        cn.Execute("update TempLggBusta" & NomePc & " set idsedeAmm = " & C_SedeAmm)
+        cn.Execute("update TempLggBusta" & NomePc & " set IdProgettoRendiconto = " & C_ProgettoRendiconto & ", idsedeCompetenza = " & C_SedeCompetenza & ", idsedeAmm = " & C_SedeAmm)
 
 
         BPNCaricaDcBitem()
@@ -52,6 +49,12 @@ Partial Class BustePagaHQCorr
         If F_CheckProgetto() = False Then
             S_MancaProgettoBL()
         End If
+
+        Exit Sub
+
+ErrHandler:
+        Me.Cursor = Cursors.Default
+        MsgBox(Err.Description)
 
     End Sub
 
