@@ -56,7 +56,7 @@ Partial Class BustePagaHQCorr
 				Exit Sub
 			End If
 
-			On Error Resume Next
+			On Error GoTo 2
 
 			' The lines are refreshed before the balance is recalculated, and the project check
 			' then runs on the refreshed lines.
@@ -87,6 +87,7 @@ Partial Class BustePagaHQCorr
 			cn.Execute(sql)
 
 
+			On Error Resume Next
 			DGBustaPaga.Rows(0).Selected = True
 
 			' In this branch nothing is saved; only the grid position is recorded before the form
@@ -98,6 +99,7 @@ Partial Class BustePagaHQCorr
 				PosDgv1 = DGBustaPaga.CurrentRow.Index
 
 			Else
+				On Error GoTo 2
 				' Every temp row is stamped with the same transaction number and Sede_Passaggio.
 				' This keeps all later deletes and inserts on one transaction.
 				Dim NumTranz As Double = N_transizione
@@ -124,6 +126,7 @@ Partial Class BustePagaHQCorr
 					Dim CMat As Integer
 					CMat = T_Cambio(ValutaIdeale.F_ValutaIso(C_Valuta), BPNDataBusta.Text)
 					CMat = CMat / 100
+					If CMat = 0 Then Err.Raise(11)
 
 					sql = "UPDATE TempLggBusta" & NomePc
 					sql = sql & vbCrLf & " SET EuroDepositi=ROUND(ImportoDepositi*10000/" & CMat & ",2)"
@@ -296,11 +299,12 @@ Partial Class BustePagaHQCorr
 
 					rrcd4.Update()
 
-					rrcd0.Close()
 				End If
+				rrcd0.Close()
 				rrcd4.Close()
 				rrcd4 = Nothing
 
+				On Error Resume Next
 				' These two deletes leave only the contact lines starting with "Emol" for this
 				' transaction. They must run before the inserts below, or the new lines would be
 				' removed.
@@ -650,6 +654,16 @@ Partial Class BustePagaHQCorr
 			SalvaInTxtComando(sql)
 			Resume Next
 			Resume 0
+2:
+			' A failure before the ledger lines are rewritten shows the error, logs sql and
+			' closes the form without touching PartitaDoppia further.
+			MsgBox(Err.Description)
+			SalvaInTxtComando(sql)
+			If ModuliUniversali.rrcd4.State <> ADODB.ObjectStateEnum.adStateClosed Then ModuliUniversali.rrcd4.Close()
+			If rrcd0.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd0.Close()
+			Me.Cursor = System.Windows.Forms.Cursors.Default
+			Me.Close()
+			Exit Sub
 		End If
 
 	End Sub
