@@ -57,7 +57,7 @@ Partial Friend Class BustePagaHQCorr
                         If rrcd0.Fields("IdProg").Value > 1 Then
 
                             sql = "Select * from TempLggBusta" & NomePc
-                            sql += vbCrLf & "WHERE Ordine = 1 or Ordine = 2"
+                            sql += vbCrLf & "WHERE Ordine = 1"
                             sql += vbCrLf & "AND IdProg = 1"
 
 
@@ -67,7 +67,6 @@ Partial Friend Class BustePagaHQCorr
                             rrcd1.Fields("ImportoDepositi").Value += rrcd0.Fields("ImportoDepositi").Value
                             rrcd1.Fields("ImportoPrelievi").Value += rrcd0.Fields("ImportoPrelievi").Value
                             rrcd1.Fields("EuroDepositi").Value += rrcd0.Fields("EuroDepositi").Value
-                            rrcd1.Fields("EuroPrelievi").Value += rrcd0.Fields("EuroPrelievi").Value
                             rrcd1.Fields("EuroPrelievi").Value += rrcd0.Fields("EuroPrelievi").Value
                             rrcd1.Fields("PercOneri").Value += rrcd0.Fields("PercOneri").Value
 
@@ -143,7 +142,7 @@ Partial Friend Class BustePagaHQCorr
                             'aggiorna le righe rimanenti scalando di uno le IdProg
                             sql = "UPDATE TempLggBusta" & NomePc & " SET IdProg = IdProg -1  "
                             sql += vbCrLf & "where Ordine between 1 and 2"
-                            sql += vbCrLf & "AND Not IdProg = 1"
+                            sql += vbCrLf & "AND IdProg > " & cod1
                             cn.Execute(sql)
 
 
@@ -163,7 +162,6 @@ Partial Friend Class BustePagaHQCorr
                             rrcd1.Fields("ImportoDepositi").Value += rrcd0.Fields("ImportoDepositi").Value
                             rrcd1.Fields("ImportoPrelievi").Value += rrcd0.Fields("ImportoPrelievi").Value
                             rrcd1.Fields("EuroDepositi").Value += rrcd0.Fields("EuroDepositi").Value
-                            rrcd1.Fields("EuroPrelievi").Value += rrcd0.Fields("EuroPrelievi").Value
                             rrcd1.Fields("EuroPrelievi").Value += rrcd0.Fields("EuroPrelievi").Value
                             rrcd1.Fields("PercOneri").Value += rrcd0.Fields("PercOneri").Value
 
@@ -347,7 +345,6 @@ Partial Friend Class BustePagaHQCorr
         If IsDate(BPNDataBusta.Text) = False Or BPNDataBusta.Text = Today Then
             BPNDataBusta.Text = BPNData.Text
         End If
-        BPNDataBusta.Text = BPNData.Text
 
         With BPNDataBusta
             .SelectionStart = 0
