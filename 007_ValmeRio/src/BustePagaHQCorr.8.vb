@@ -10,7 +10,7 @@ Partial Friend Class BustePagaHQCorr
             sql = sql & vbCrLf & " ORDER BY NomeSocietà  + ' ' + Badge"
             Call CaricaCB2(BPNDipendente, sql, "nomesocietà", "idcontatto")
             On Error Resume Next
-            BPNDipendente.Text = CaricaValore("contatti", "nomesocietà", "idcontatto", C_Contatto)
+            BPNDipendente.Text = CaricaValore("contatti", "NomeSocietà + ' ' + Badge", "idcontatto", C_Contatto)
         End If
 
         If eventArgs.KeyCode = System.Windows.Forms.Keys.F8 And eventArgs.Shift = 0 Then
@@ -25,7 +25,7 @@ Partial Friend Class BustePagaHQCorr
             sql = sql & vbCrLf & " ORDER BY NomeSocietà  + ' ' + Badge"
             Call CaricaCB2(BPNDipendente, sql, "nomesocietà", "idcontatto")
             On Error Resume Next
-            BPNDipendente.Text = CaricaValore("contatti", "nomesocietà", "idcontatto", C_Contatto)
+            BPNDipendente.Text = CaricaValore("contatti", "NomeSocietà + ' ' + Badge", "idcontatto", C_Contatto)
         End If
 
         If eventArgs.KeyCode = System.Windows.Forms.Keys.F9 And eventArgs.Shift = 0 Then
@@ -37,7 +37,7 @@ Partial Friend Class BustePagaHQCorr
             sql = sql & vbCrLf & " ORDER BY NomeSocietà  + ' ' + Badge"
             Call CaricaCB2(BPNDipendente, sql, "nomesocietà", "idcontatto")
             On Error Resume Next
-            BPNDipendente.Text = CaricaValore("contatti", "nomesocietà", "idcontatto", C_Contatto)
+            BPNDipendente.Text = CaricaValore("contatti", "NomeSocietà + ' ' + Badge", "idcontatto", C_Contatto)
         End If
         If eventArgs.KeyCode = System.Windows.Forms.Keys.F3 And eventArgs.Shift = 0 Then
             Id_Fornitore = 0
@@ -51,10 +51,16 @@ Partial Friend Class BustePagaHQCorr
             Exit Sub
         End If
         On Error Resume Next
+        Dim ContattoPrec As Object = C_Contatto
         C_Contatto = CDbl(BPNDipendente.SelectedValue)
         C_TipoAnagraficaNew = F_IdTipoAnagrafica(C_Contatto)
         If Not C_TipoAnagrafica = C_TipoAnagraficaNew Then
-            MsgBox("E' cambiata la struttura della busta paga!!!!", MsgBoxStyle.OkCancel)
+            If MsgBox("E' cambiata la struttura della busta paga!!!!", MsgBoxStyle.OkCancel) = MsgBoxResult.Cancel Then
+                C_Contatto = ContattoPrec
+                C_TipoAnagraficaNew = F_IdTipoAnagrafica(C_Contatto)
+                BPNDipendente.Text = CaricaValore("contatti", "NomeSocietà + ' ' + Badge", "idcontatto", C_Contatto)
+                Exit Sub
+            End If
         End If
         BPNDipendente.Text = BPNDipendente.GetItemText(BPNDipendente.SelectedItem)
 
