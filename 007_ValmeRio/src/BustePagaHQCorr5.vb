@@ -224,7 +224,8 @@ Partial Friend Class BustePagaHQCorr
         Exit Sub
 
 Err_Ridimensiona:
-        ' Every error resumes at the next statement, so this sub never raises to its caller.
+        ' Every error is shown and then resumes at the next statement, so this sub never raises to its caller.
+        MsgBox(Err.Description)
         Resume Next
 
     End Sub
@@ -360,6 +361,7 @@ Err_Ridimensiona:
     Private Sub DGBustaPaga_DoubleClick(sender As Object, e As EventArgs) Handles DGBustaPaga.DoubleClick
 
         PosDgv1 = 0
+        If DGBustaPaga.CurrentRow Is Nothing Then Exit Sub
         PosDgv1 = DGBustaPaga.CurrentRow.Index
         PosStart1 = DGBustaPaga.FirstDisplayedScrollingRowIndex
 
