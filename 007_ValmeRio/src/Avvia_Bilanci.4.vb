@@ -261,7 +261,7 @@ errActivo:
         sql = sql & vbCrLf & " GruppiCogeRiclCee.IdCodice"
 
 errPasivo:
-        On Error GoTo errPasivo
+        On Error GoTo errApertura
         rrcd2.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         On Error Resume Next
         If Not rrcd2.EOF Then
@@ -436,7 +436,7 @@ errPasivo:
 
         'ONERI	----------------------------------------------------------		
 errOneri:
-        On Error GoTo errOneri
+        On Error GoTo errApertura
         rrcd2.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         On Error Resume Next
         If Not rrcd2.EOF Then
@@ -543,7 +543,7 @@ errOneri:
         sql = sql & vbCrLf & " GruppiCogeRiclCee.IdCodice"
 
 errProventi:
-        On Error GoTo errProventi
+        On Error GoTo errApertura
         rrcd2.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         On Error Resume Next
         If Not rrcd2.EOF Then
