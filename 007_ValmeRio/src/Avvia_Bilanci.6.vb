@@ -91,9 +91,8 @@ Partial Class Avvia_Bilanci
         sql = sql & vbCrLf & " ORDER BY"
         sql = sql & vbCrLf & " IsoValuta, Inizio, Fine, Ordine,   IDMacro, IdAreaBil, IdProgettoRendiconto,  IdGruppi,  Contoreport,  Saldo"
 L0:
-        ' If Open raises, control returns to L0 and the same Open runs again, with no limit on the
-        ' number of tries.
-        On Error GoTo L0
+        ' If Open raises, ErrApertura shows the error and leaves the routine.
+        On Error GoTo ErrApertura
         rrcd2.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         ' From here until the next On Error, failing statements are passed over silently. For
         ' example, a field write on an rrcd1 with no current record changes nothing.
@@ -288,7 +287,7 @@ L0:
         sql = sql & vbCrLf & " ORDER BY"
         sql = sql & vbCrLf & " IsoValuta, Inizio, Fine, Ordine,   IDMacro, IdAreaBil, IdProgettoRendiconto,  IdGruppi,  Contoreport,  Saldo"
 L1:
-        On Error GoTo L1
+        On Error GoTo ErrApertura
         rrcd2.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         On Error Resume Next
         If Not rrcd2.EOF Then
@@ -488,7 +487,7 @@ L1:
         sql = sql & vbCrLf & " ORDER BY"
         sql = sql & vbCrLf & " IsoValuta, Inizio, Fine, Ordine,   IDMacro, IdAreaBil, IdProgettoRendiconto,  IdGruppi,  Contoreport,  Saldo"
 L2:
-        On Error GoTo L2
+        On Error GoTo ErrApertura
         rrcd2.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         On Error Resume Next
         ' From here this pass runs under L4 instead of Resume Next. A write on an empty rrcd1
@@ -858,7 +857,7 @@ L2:
         sql = sql & vbCrLf & " ORDER BY"
         sql = sql & vbCrLf & " IsoValuta, Inizio, Fine, Ordine,   IDMacro, IdAreaBil, IdProgettoRendiconto,  IdGruppi,  Contoreport,  Saldo"
 L3:
-        On Error GoTo L3
+        On Error GoTo ErrApertura
         rrcd2.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         On Error Resume Next
         If Not rrcd2.EOF Then
@@ -1233,8 +1232,7 @@ L3:
         sql = sql & vbCrLf & " LEFT(IdGruppiD, 1)"
         sql = sql & vbCrLf & " HAVING      (IDMacroContiCogeD = 3) AND (NOT (SUM(ImportoD) IS NULL))"
 
-L5:
-        On Error GoTo L5
+        On Error GoTo ErrApertura
         rrcd2.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         On Error Resume Next
 
@@ -1302,8 +1300,7 @@ L5:
         sql = sql & vbCrLf & " LEFT(IdGruppiA, 1)"
         sql = sql & vbCrLf & " HAVING      (IDMacroContiCogeA = 2) AND (NOT (SUM(ImportoA) IS NULL))"
 
-L6:
-        On Error GoTo L6
+        On Error GoTo ErrApertura
         rrcd2.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         On Error Resume Next
 
@@ -1362,8 +1359,7 @@ L6:
         sql = sql & vbCrLf & " IdAreaBil,"
         sql = sql & vbCrLf & " IdProgettoRendiconto"
         sql = sql & vbCrLf & " HAVING      (IDMacroContiCogeD = 4) AND (NOT (SUM(ImportoD) IS NULL))"
-L7:
-        On Error GoTo L7
+        On Error GoTo ErrApertura
         rrcd2.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         On Error Resume Next
 
@@ -1419,8 +1415,7 @@ L7:
         sql = sql & vbCrLf & " IdAreaBil,"
         sql = sql & vbCrLf & " IdProgettoRendiconto"
         sql = sql & vbCrLf & " HAVING      (IDMacroContiCogeA = 1) AND (NOT (SUM(ImportoA) IS NULL))"
-L8:
-        On Error GoTo L8
+        On Error GoTo ErrApertura
         rrcd2.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         On Error Resume Next
         If Not rrcd2.EOF Then
@@ -1519,6 +1514,9 @@ L8:
 
 
         ' Keeps normal flow out of the L4 handler.
+        Exit Sub
+ErrApertura:
+        MsgBox(Err.Description)
         Exit Sub
 L4:
         ' 3021 is ADO's "no current record" error (BOF or EOF is true). Whichever recordset raised
