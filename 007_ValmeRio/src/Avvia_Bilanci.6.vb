@@ -1321,6 +1321,10 @@ L3:
                 sql = "select * from BilancioSezioniContra where idgruppia like '" & TestoSql(rrcd2.Fields("IdGruppi").Value) & "T' "
 
                 .Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+                If .EOF Then
+                    .AddNew()
+                    .Fields("idgruppiA").Value = rrcd2.Fields("IdGruppi").Value & "T"
+                End If
 
                 .Fields("ImportoContoA").Value = rrcd2.Fields("saldo").Value
 
