@@ -125,9 +125,9 @@ Partial Friend Class Avvia_Bilanci
 			StrSql = StrSql & vbCrLf & ""
 			StrSql = StrSql & vbCrLf & " P.idprogettorendiconto"
 
-			' UNION, not UNION ALL, merges rows that are equal in every column, Saldo included.
+			' UNION ALL, not UNION, keeps rows that are equal in every column, Saldo included.
 			' All three blocks must list the same columns in the same order.
-			StrSql = StrSql & vbCrLf & " UNION  SELECT "
+			StrSql = StrSql & vbCrLf & " UNION ALL SELECT "
 			StrSql = StrSql & vbCrLf & "'" & Replace(IsoValuta, "'", "''") & "' as IsoValuta , "
 
 			StrSql = StrSql & vbCrLf & "'" & CStr(DataIni) & "' as Inizio , "
@@ -223,7 +223,7 @@ Partial Friend Class Avvia_Bilanci
 
 			'personalizzazione consorzio/ on the ground
 
-			StrSql = StrSql & vbCrLf & " UNION SELECT "
+			StrSql = StrSql & vbCrLf & " UNION ALL SELECT "
 			StrSql = StrSql & vbCrLf & "'" & Replace(IsoValuta, "'", "''") & "' as IsoValuta , "
 
 			StrSql = StrSql & vbCrLf & "'" & CStr(DataIni) & "' as Inizio , "
@@ -327,15 +327,15 @@ Partial Friend Class Avvia_Bilanci
 			StrSql = StrSql & vbCrLf & " P.idprogettorendiconto"
 			' This closes the parenthesis opened after "as".
 			StrSql = StrSql & vbCrLf & " )"
-            On Error GoTo errore
-            EseguiSqlComm(StrSql)
+            On Error GoTo 0
+            cn.Execute(StrSql)
 			' The linked tables are refreshed after the view is rebuilt.
 			RefreshLinks()
 			Exit Sub
 errore:
-			' Every error lands here and resumes at the next statement. A failed drop, such as on
-			' the first run when the view does not exist yet, goes on to the create. A failed
-			' create still reaches RefreshLinks.
+			' Errors before the create land here and resume at the next statement. A failed drop,
+			' such as on the first run when the view does not exist yet, goes on to the create. A failed
+			' create is raised to the caller.
 			Resume Next
 		End Sub
 End Class
