@@ -205,8 +205,8 @@ Fl = "Create view EstrazioneBilancioProgetto as ("
         Fl = Fl & vbCrLf & " P.idprogettorendiconto"
         ' The three SELECTs must list the same columns in the same order and with the same
         ' optional extras. Each optional column is therefore added under identical conditions in
-        ' every branch. UNION also merges rows that are equal in every column across branches.
-        Fl = Fl & vbCrLf & " UNION SELECT "
+        ' every branch. UNION ALL keeps rows that are equal in every column across branches.
+        Fl = Fl & vbCrLf & " UNION ALL SELECT "
         Fl = Fl & vbCrLf & "'" & Replace(IsoValuta, "'", "''") & "' as IsoValuta , "
         Fl = Fl & vbCrLf & "'" & DataIni & "' as Inizio , "
         Fl = Fl & vbCrLf & "'" & DataFin & "' as Fine , "
@@ -360,7 +360,7 @@ Fl = "Create view EstrazioneBilancioProgetto as ("
         Fl = Fl & vbCrLf & " gruppicoge.Dettagli, "
         Fl = Fl & vbCrLf & " P.idprogettorendiconto"
 
-        Fl = Fl & vbCrLf & " UNION  SELECT "
+        Fl = Fl & vbCrLf & " UNION ALL SELECT "
 
         Fl = Fl & vbCrLf & "'" & Replace(IsoValuta, "'", "''") & "' as IsoValuta , "
         Fl = Fl & vbCrLf & "'" & DataIni & "' as Inizio , "
