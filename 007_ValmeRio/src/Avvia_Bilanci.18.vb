@@ -224,9 +224,8 @@ Partial Friend Class Avvia_Bilanci
         StringaSql = StringaSql & vbCrLf & " P.idsedeamm"
 
 
-        ' UNION without ALL removes rows that are identical in every column across the three
-        ' parts.
-        StringaSql = StringaSql & vbCrLf & " UNION  SELECT "
+        ' UNION ALL keeps rows that are identical in every column across the three parts.
+        StringaSql = StringaSql & vbCrLf & " UNION ALL SELECT "
         StringaSql = StringaSql & vbCrLf & "'" & Replace(IsoValuta, "'", "''") & "' as IsoValuta , "
         StringaSql = StringaSql & vbCrLf & "'" & DataIni & "' as Inizio , "
         StringaSql = StringaSql & vbCrLf & "'" & DataFin & "' as Fine , "
@@ -389,7 +388,7 @@ Partial Friend Class Avvia_Bilanci
         StringaSql = StringaSql & vbCrLf & " P.idsedeamm"
 
         ' The third part covers balance-sheet accounts. Its area comes from AreeBilanci.
-        StringaSql = StringaSql & vbCrLf & " UNION  SELECT "
+        StringaSql = StringaSql & vbCrLf & " UNION ALL SELECT "
         StringaSql = StringaSql & vbCrLf & "'" & Replace(IsoValuta, "'", "''") & "' as IsoValuta , "
         StringaSql = StringaSql & vbCrLf & "'" & DataIni & "' as Inizio , "
         StringaSql = StringaSql & vbCrLf & "'" & DataFin & "' as Fine , "
