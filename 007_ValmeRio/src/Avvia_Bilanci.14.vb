@@ -416,7 +416,7 @@ Partial Friend Class Avvia_Bilanci
         ' Error trapping is restored before the CREATE, so a failing view definition reaches the
         ' caller instead of being skipped. RefreshLinks runs only after the CREATE succeeds.
         On Error GoTo 0
-        EseguiSqlComm(Sql)
+        cn.Execute(Sql)
         RefreshLinks()
         Exit Sub
 
