@@ -445,8 +445,8 @@ L0:
 
         sql = sql & vbCrLf & " )"
 
-        On Error GoTo L0
-        EseguiSqlComm(sql)
+        On Error GoTo 0
+        cn.Execute(sql)
 
         Exit Sub
 L0:
