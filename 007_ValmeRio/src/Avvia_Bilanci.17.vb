@@ -528,9 +528,9 @@ Partial Friend Class Avvia_Bilanci
 
         Sql = Sql & " ) "
 
-        ' From here on a failure jumps to L0, which saves the SQL text and resumes at the next
-        ' line. RefreshLinks therefore runs even when Create view failed.
-        On Error GoTo L0
+        ' The handler is cleared before the create, so a failed Create view reaches the caller
+        ' and RefreshLinks runs only after it succeeds.
+        On Error GoTo 0
         cn.Execute(Sql)
 
         CollegaTabelleLinked.RefreshLinks()
