@@ -166,9 +166,8 @@ Partial Class ChiusurPerFineEs
             SR = SR & vbCrLf & ",P.idValuta "
         End If
 
-        ' UNION also merges rows that are equal in every column across branches. UNION ALL would
-        ' keep them apart.
-        SR = SR & vbCrLf & " UNION  SELECT "
+        ' UNION ALL keeps rows that are equal in every column across branches apart.
+        SR = SR & vbCrLf & " UNION ALL SELECT "
         SR = SR & vbCrLf & "'" & Replace(IsoValuta, "'", "''") & "' as IsoValuta , "
         SR = SR & vbCrLf & "'" & DataIni & "' as Inizio , "
         SR = SR & vbCrLf & "'" & DataFin & "' as Fine , "
@@ -288,7 +287,7 @@ Partial Class ChiusurPerFineEs
         End If
 
         On Error GoTo Detect_Err
-        SR = SR & vbCrLf & " UNION  SELECT "
+        SR = SR & vbCrLf & " UNION ALL SELECT "
         SR = SR & vbCrLf & "'" & Replace(IsoValuta, "'", "''") & "' as IsoValuta , "
         SR = SR & vbCrLf & "'" & DataIni & "' as Inizio , "
         SR = SR & vbCrLf & "'" & DataFin & "' as Fine , "
@@ -410,7 +409,7 @@ Partial Class ChiusurPerFineEs
         SR = SR & vbCrLf & " HAVING  "
 
         SR = SR & vbCrLf & " ((Sum(Eurodepositi-EuroPrelievi) <>0) "
-        SR = SR & vbCrLf & " OR (Sum(Eurodepositi-EuroPrelievi) = NULL and NOT BExcl =1) "
+        SR = SR & vbCrLf & " OR (Sum(Eurodepositi-EuroPrelievi) IS NULL and NOT BExcl =1) "
         SR = SR & vbCrLf & " OR (Sum(Eurodepositi-EuroPrelievi) =0 and NOT BExcl =1))"
 
         SR = SR & vbCrLf & " ) "
