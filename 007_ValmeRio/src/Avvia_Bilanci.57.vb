@@ -197,7 +197,7 @@ Partial Friend Class Avvia_Bilanci
 		' When BExcl is NULL, NOT BExcl = 1 is unknown, so the group is dropped.
 		MySql = MySql & vbCrLf & " HAVING  "
 		MySql = MySql & vbCrLf & " ((Sum(Eurodepositi-EuroPrelievi) <>0) "
-		MySql = MySql & vbCrLf & " OR (Sum(Eurodepositi-EuroPrelievi) = NULL and NOT BExcl =1) "
+		MySql = MySql & vbCrLf & " OR (Sum(Eurodepositi-EuroPrelievi) IS NULL and NOT BExcl =1) "
 		MySql = MySql & vbCrLf & " OR (Sum(Eurodepositi-EuroPrelievi) =0 and NOT BExcl =1))"
 		MySql = MySql & vbCrLf & " )"
 
