@@ -194,10 +194,10 @@ Partial Friend Class Avvia_Bilanci
             Case CheckState.Unchecked
                 ' The final formula covers from row 5 to the last row written and goes in the same
                 ' Balance column as the subtotals.
-                Stringa = "=SOMMA(C5:C" & CntRiga & ")-SOMMA(D5:D" & CntRiga & ")"
+                Stringa = "=SUM(C5:C" & CntRiga & ")-SUM(D5:D" & CntRiga & ")"
                 CntColonna = 5
             Case Else
-                Stringa = "=SOMMA(D5:D" & CntRiga & ")-SOMMA(E5:E" & CntRiga & ")"
+                Stringa = "=SUM(D5:D" & CntRiga & ")-SUM(E5:E" & CntRiga & ")"
                 CntColonna = 6
         End Select
         MyXl.Application.Cells(CntRiga, CntColonna).Value = Stringa
