@@ -25,11 +25,11 @@ Partial Friend Class Avvia_Bilanci
         'calcolo
 
         If Check8.CheckState = CheckState.Unchecked Then
-            Stringa = "=SOMMA(C" & rigInizio & ":C" & Rig & ")-SOMMA(D" & rigInizio & ":D" & Rig & ")"
+            Stringa = "=SUM(C" & rigInizio & ":C" & Rig & ")-SUM(D" & rigInizio & ":D" & Rig & ")"
             P = 5
         Else
             P = 6
-            Stringa = "=SOMMA(D" & rigInizio & ":D" & Rig & ")-SOMMA(E" & rigInizio & ":E" & Rig & ")"
+            Stringa = "=SUM(D" & rigInizio & ":D" & Rig & ")-SUM(E" & rigInizio & ":E" & Rig & ")"
         End If
 
         MyXl.Application.Cells(Rig, P).Value = Stringa
