@@ -244,7 +244,7 @@ Partial Friend Class Avvia_Bilanci
         Total1(BudgetItemOld, NRowSaldo, I)
 
         M = 6
-        Stringa = "=SOMMA(E5:E" & I & ")"
+        Stringa = "=SUM(E5:E" & I & ")"
         MyXl.Application.Cells(I, M).Value = Stringa
         Exit Sub
 ErrExportRiepEuroCP:
