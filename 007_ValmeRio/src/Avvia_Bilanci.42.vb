@@ -120,12 +120,12 @@ Partial Class Avvia_Bilanci
         ' Whatever Check8 says, the subtotal is F minus G written in H (column 8), as in the other
         ' sections: the flow rows always have their debit in F and credit in G.
         If Check8.CheckState <> CheckState.Unchecked Then
-            ' Example: exported rows 8 to 11 give =SOMMA(F8:F11)-SOMMA(G8:G11).
-            ApriDbSede.Stringa = "=SOMMA(F" & LastRg & ":F" & (Rg - 1) & ")-SOMMA(G" & LastRg & ":G" & (Rg - 1) & ")"
+            ' Example: exported rows 8 to 11 give =SUM(F8:F11)-SUM(G8:G11).
+            ApriDbSede.Stringa = "=SUM(F" & LastRg & ":F" & (Rg - 1) & ")-SUM(G" & LastRg & ":G" & (Rg - 1) & ")"
             Col = 8
         Else
             Col = 8
-            ApriDbSede.Stringa = "=SOMMA(F" & LastRg & ":F" & (Rg - 1) & ")-SOMMA(G" & LastRg & ":G" & (Rg - 1) & ")"
+            ApriDbSede.Stringa = "=SUM(F" & LastRg & ":F" & (Rg - 1) & ")-SUM(G" & LastRg & ":G" & (Rg - 1) & ")"
         End If
 
         Dim SaldoIniziale As Double
@@ -165,12 +165,12 @@ Partial Class Avvia_Bilanci
 
         MyXl.Application.Cells(Rg, Col).Value = "Incomes  Cash"
         Col = 8
-        ApriDbSede.Stringa = "=SOMMA(F" & LastRg & ":F" & (Rg - 1) & ")-SOMMA(G" & LastRg & ":G" & (Rg - 1) & ")"
+        ApriDbSede.Stringa = "=SUM(F" & LastRg & ":F" & (Rg - 1) & ")-SUM(G" & LastRg & ":G" & (Rg - 1) & ")"
         MyXl.Application.Cells(Rg, Col).Value = ApriDbSede.Stringa
         ' Relative reference from column 13: column K minus column L over the N_RigheRset rows
         ' directly above. With 4 rows the range is R[-4] to R[-1].
-        ApriDbSede.Stringa = "=SOMMA(R[-" & N_RigheRset & "]C[-2]:R[-1]C[-2])-SOMMA(R[-" & N_RigheRset & "]C[-1]:R[-1]C[-1])"
-        MyXl.Application.Cells(Rg, 13).Value = ApriDbSede.Stringa
+        ApriDbSede.Stringa = "=SUM(R[-" & N_RigheRset & "]C[-2]:R[-1]C[-2])-SUM(R[-" & N_RigheRset & "]C[-1]:R[-1]C[-1])"
+        MyXl.Application.Cells(Rg, 13).FormulaR1C1 = ApriDbSede.Stringa
         FormattaRiga(Rg)
         ' Row of the cash incomes subtotal. It is reused both in the final liquidity formula and
         ' in Total Revenues.
@@ -200,10 +200,10 @@ Partial Class Avvia_Bilanci
         Col = 5
         MyXl.Application.Cells(Rg, Col).Value = "Funds Available"
         Col = 8
-        ApriDbSede.Stringa = "=SOMMA(F" & LastRg & ":F" & (Rg - 1) & ")-SOMMA(G" & LastRg & ":G" & (Rg - 1) & ")"
+        ApriDbSede.Stringa = "=SUM(F" & LastRg & ":F" & (Rg - 1) & ")-SUM(G" & LastRg & ":G" & (Rg - 1) & ")"
         MyXl.Application.Cells(Rg, Col).Value = ApriDbSede.Stringa
-        ApriDbSede.Stringa = "=SOMMA(R[-" & N_RigheRset & "]C[-2]:R[-1]C[-2])-SOMMA(R[-" & N_RigheRset & "]C[-1]:R[-1]C[-1])"
-        MyXl.Application.Cells(Rg, 13).Value = ApriDbSede.Stringa
+        ApriDbSede.Stringa = "=SUM(R[-" & N_RigheRset & "]C[-2]:R[-1]C[-2])-SUM(R[-" & N_RigheRset & "]C[-1]:R[-1]C[-1])"
+        MyXl.Application.Cells(Rg, 13).FormulaR1C1 = ApriDbSede.Stringa
         FormattaRiga(Rg)
         SaldoOld = Rg
 
@@ -230,10 +230,10 @@ Partial Class Avvia_Bilanci
         Col = 5
         MyXl.Application.Cells(Rg, Col).Value = "Expenditures paid by Cash"
         Col = 8
-        ApriDbSede.Stringa = "=SOMMA(F" & LastRg & ":F" & (Rg - 1) & ")-SOMMA(G" & LastRg & ":G" & (Rg - 1) & ")"
+        ApriDbSede.Stringa = "=SUM(F" & LastRg & ":F" & (Rg - 1) & ")-SUM(G" & LastRg & ":G" & (Rg - 1) & ")"
         MyXl.Application.Cells(Rg, Col).Value = ApriDbSede.Stringa
-        ApriDbSede.Stringa = "=SOMMA(R[-" & N_RigheRset & "]C[-2]:R[-1]C[-2])-SOMMA(R[-" & N_RigheRset & "]C[-1]:R[-1]C[-1])"
-        MyXl.Application.Cells(Rg, 13).Value = ApriDbSede.Stringa
+        ApriDbSede.Stringa = "=SUM(R[-" & N_RigheRset & "]C[-2]:R[-1]C[-2])-SUM(R[-" & N_RigheRset & "]C[-1]:R[-1]C[-1])"
+        MyXl.Application.Cells(Rg, 13).FormulaR1C1 = ApriDbSede.Stringa
         FormattaRiga(Rg)
         ' Row of the cash expenditures subtotal. It is subtracted in the liquidity formula and
         ' reused in Total Expenditures.
@@ -267,10 +267,10 @@ Partial Class Avvia_Bilanci
         Col = 5
         MyXl.Application.Cells(Rg, Col).Value = "Receivebles changes by Cash"
         Col = 8
-        ApriDbSede.Stringa = "=SOMMA(F" & LastRg & ":F" & (Rg - 1) & ")-SOMMA(G" & LastRg & ":G" & (Rg - 1) & ")"
+        ApriDbSede.Stringa = "=SUM(F" & LastRg & ":F" & (Rg - 1) & ")-SUM(G" & LastRg & ":G" & (Rg - 1) & ")"
         MyXl.Application.Cells(Rg, Col).Value = ApriDbSede.Stringa
-        ApriDbSede.Stringa = "=SOMMA(R[-" & N_RigheRset & "]C[-2]:R[-1]C[-2])-SOMMA(R[-" & N_RigheRset & "]C[-1]:R[-1]C[-1])"
-        MyXl.Application.Cells(Rg, 13).Value = ApriDbSede.Stringa
+        ApriDbSede.Stringa = "=SUM(R[-" & N_RigheRset & "]C[-2]:R[-1]C[-2])-SUM(R[-" & N_RigheRset & "]C[-1]:R[-1]C[-1])"
+        MyXl.Application.Cells(Rg, 13).FormulaR1C1 = ApriDbSede.Stringa
 
         FormattaRiga(Rg)
         FormattaRiga(Rg)
@@ -305,10 +305,10 @@ Partial Class Avvia_Bilanci
         Col = 5
         MyXl.Application.Cells(Rg, Col).Value = "Payables changed by Cash"
         Col = 8
-        ApriDbSede.Stringa = "=SOMMA(F" & LastRg & ":F" & (Rg - 1) & ")-SOMMA(G" & LastRg & ":G" & (Rg - 1) & ")"
+        ApriDbSede.Stringa = "=SUM(F" & LastRg & ":F" & (Rg - 1) & ")-SUM(G" & LastRg & ":G" & (Rg - 1) & ")"
         MyXl.Application.Cells(Rg, Col).Value = ApriDbSede.Stringa
-        ApriDbSede.Stringa = "=SOMMA(R[-" & N_RigheRset & "]C[-2]:R[-1]C[-2])-SOMMA(R[-" & N_RigheRset & "]C[-1]:R[-1]C[-1])"
-        MyXl.Application.Cells(Rg, 13).Value = ApriDbSede.Stringa
+        ApriDbSede.Stringa = "=SUM(R[-" & N_RigheRset & "]C[-2]:R[-1]C[-2])-SUM(R[-" & N_RigheRset & "]C[-1]:R[-1]C[-1])"
+        MyXl.Application.Cells(Rg, 13).FormulaR1C1 = ApriDbSede.Stringa
         FormattaRiga(Rg)
         ' Row of the payables subtotal, added in the liquidity formula.
         TotUsc19 = Rg
@@ -384,10 +384,10 @@ Partial Class Avvia_Bilanci
         Col = 5
         MyXl.Application.Cells(Rg, Col).Value = "Liquidity Final Balance From bookkeeping"
         Col = 8
-        ApriDbSede.Stringa = "=SOMMA(F" & LastRg & ":F" & (Rg - 1) & ")-SOMMA(G" & LastRg & ":G" & (Rg - 1) & ")"
+        ApriDbSede.Stringa = "=SUM(F" & LastRg & ":F" & (Rg - 1) & ")-SUM(G" & LastRg & ":G" & (Rg - 1) & ")"
         MyXl.Application.Cells(Rg, Col).Value = ApriDbSede.Stringa
-        ApriDbSede.Stringa = "=SOMMA(R[-" & N_RigheRset & "]C[-2]:R[-1]C[-2])-SOMMA(R[-" & N_RigheRset & "]C[-1]:R[-1]C[-1])"
-        MyXl.Application.Cells(Rg, 13).Value = ApriDbSede.Stringa
+        ApriDbSede.Stringa = "=SUM(R[-" & N_RigheRset & "]C[-2]:R[-1]C[-2])-SUM(R[-" & N_RigheRset & "]C[-1]:R[-1]C[-1])"
+        MyXl.Application.Cells(Rg, 13).FormulaR1C1 = ApriDbSede.Stringa
 
         FormattaRiga(Rg)
         Rg = Rg + 1
@@ -446,10 +446,10 @@ Partial Class Avvia_Bilanci
         Col = 5
         MyXl.Application.Cells(Rg, Col).Value = "Incomes  non Cash"
         Col = 8
-        ApriDbSede.Stringa = "=SOMMA(F" & LastRg & ":F" & (Rg - 1) & ")-SOMMA(G" & LastRg & ":G" & (Rg - 1) & ")"
+        ApriDbSede.Stringa = "=SUM(F" & LastRg & ":F" & (Rg - 1) & ")-SUM(G" & LastRg & ":G" & (Rg - 1) & ")"
         MyXl.Application.Cells(Rg, Col).Value = ApriDbSede.Stringa
-        ApriDbSede.Stringa = "=SOMMA(R[-" & N_RigheRset & "]C[-2]:R[-1]C[-2])-SOMMA(R[-" & N_RigheRset & "]C[-1]:R[-1]C[-1])"
-        MyXl.Application.Cells(Rg, 13).Value = ApriDbSede.Stringa
+        ApriDbSede.Stringa = "=SUM(R[-" & N_RigheRset & "]C[-2]:R[-1]C[-2])-SUM(R[-" & N_RigheRset & "]C[-1]:R[-1]C[-1])"
+        MyXl.Application.Cells(Rg, 13).FormulaR1C1 = ApriDbSede.Stringa
 
         FormattaRiga(Rg)
 
@@ -484,10 +484,10 @@ Partial Class Avvia_Bilanci
         Col = 5
         MyXl.Application.Cells(Rg, Col).Value = "Expeditures non Cash"
         Col = 8
-        ApriDbSede.Stringa = "=SOMMA(F" & LastRg & ":F" & (Rg - 1) & ")-SOMMA(G" & LastRg & ":G" & (Rg - 1) & ")"
+        ApriDbSede.Stringa = "=SUM(F" & LastRg & ":F" & (Rg - 1) & ")-SUM(G" & LastRg & ":G" & (Rg - 1) & ")"
         MyXl.Application.Cells(Rg, Col).Value = ApriDbSede.Stringa
-        ApriDbSede.Stringa = "=SOMMA(R[-" & N_RigheRset & "]C[-2]:R[-1]C[-2])-SOMMA(R[-" & N_RigheRset & "]C[-1]:R[-1]C[-1])"
-        MyXl.Application.Cells(Rg, 13).Value = ApriDbSede.Stringa
+        ApriDbSede.Stringa = "=SUM(R[-" & N_RigheRset & "]C[-2]:R[-1]C[-2])-SUM(R[-" & N_RigheRset & "]C[-1]:R[-1]C[-1])"
+        MyXl.Application.Cells(Rg, 13).FormulaR1C1 = ApriDbSede.Stringa
 
         FormattaRiga(Rg)
         ' Row of the non-cash expenditures subtotal, added into Total Expenditures.
@@ -589,10 +589,10 @@ Partial Class Avvia_Bilanci
         Col = 5
         MyXl.Application.Cells(Rg, Col).Value = "Expeditures - Total Amount"
         Col = 8
-        ApriDbSede.Stringa = "=SOMMA(F" & LastRg & ":F" & (Rg - 1) & ")-SOMMA(G" & LastRg & ":G" & (Rg - 1) & ")"
+        ApriDbSede.Stringa = "=SUM(F" & LastRg & ":F" & (Rg - 1) & ")-SUM(G" & LastRg & ":G" & (Rg - 1) & ")"
         MyXl.Application.Cells(Rg, Col).Value = ApriDbSede.Stringa
-        ApriDbSede.Stringa = "=SOMMA(R[-" & N_RigheRset & "]C[-2]:R[-1]C[-2])-SOMMA(R[-" & N_RigheRset & "]C[-1]:R[-1]C[-1])"
-        MyXl.Application.Cells(Rg, 13).Value = ApriDbSede.Stringa
+        ApriDbSede.Stringa = "=SUM(R[-" & N_RigheRset & "]C[-2]:R[-1]C[-2])-SUM(R[-" & N_RigheRset & "]C[-1]:R[-1]C[-1])"
+        MyXl.Application.Cells(Rg, 13).FormulaR1C1 = ApriDbSede.Stringa
         FormattaRiga(Rg)
         ColoraRiga(Rg, 12, 37)
         ' Leaves before the handler label so the normal path never runs Resume Next outside an
