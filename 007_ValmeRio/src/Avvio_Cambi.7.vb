@@ -173,7 +173,8 @@ L0:
         If Check2.CheckState = CheckState.Checked Then
             ' Period label for grouping. Style 112 gives yyyymmdd, so nchar(4) keeps the year. The
             ' month is not zero-padded, so 15 Mar 2023 becomes "2023-3 " (nchar pads with a
-            ' space). The ORDER BY sorts it as text, so "2023-10" comes before "2023-3 ".
+            ' space). As text "2023-10" would come before "2023-3 ", so the ORDER BY uses the
+            ' month as yyyymm.
             sql += vbCrLf & " , CONVERT(nchar(4), DataFattura  , 112)+'-'+CONVERT(nchar(2), Month(DataFattura)  , 112)"
         Else
             sql += vbCrLf & " , CONVERT(nchar(4), DataReport  , 112)+'-'+CONVERT(nchar(2), Month(DataReport)  , 112)"
@@ -219,8 +220,8 @@ L0:
         ' Transactions already in the project's report currency need no conversion, so they are
         ' never reported as missing.
         sql += vbCrLf & " AND NOT P.IdValuta = PR.IdValutaReport"
-        ' The GROUP BY and ORDER BY repeat the SELECT period expression under the same Check2
-        ' test. All three branches must use the same date column, or the query fails.
+        ' The GROUP BY repeats the SELECT period expression, and the ORDER BY takes its month,
+        ' under the same Check2 test. All three must use the same date column, or the query fails.
         sql += vbCrLf & " GROUP BY "
         sql += vbCrLf & " Pr.TitoloBreve"
         If Check2.CheckState = CheckState.Checked Then
@@ -236,9 +237,9 @@ L0:
         sql += vbCrLf & " Pr.TitoloBreve"
         sql += vbCrLf & " , v.Descrizione "
         If Check2.CheckState = CheckState.Checked Then
-            sql += vbCrLf & " , CONVERT(nchar(4), DataFattura  , 112)+'-'+CONVERT(nchar(2), Month(DataFattura)  , 112)"
+            sql += vbCrLf & " , CONVERT(nchar(6), MIN(DataFattura), 112)"
         Else
-            sql += vbCrLf & " , CONVERT(nchar(4), DataReport  , 112)+'-'+CONVERT(nchar(2), Month(DataReport)  , 112)"
+            sql += vbCrLf & " , CONVERT(nchar(6), MIN(DataReport), 112)"
         End If
 
 
@@ -367,7 +368,7 @@ L0:
             sql += vbCrLf & " , V.Descrizione"
             sql += vbCrLf & " , IdValuta"
             sql += vbCrLf & " ORDER BY "
-            sql += vbCrLf & "  CONVERT(nchar(4), DataFattura  , 112)+'-'+CONVERT(nchar(2), Month(DataFattura)  , 112)"
+            sql += vbCrLf & "  CONVERT(nchar(6), MIN(DataFattura), 112)"
             sql += vbCrLf & " , V.Descrizione"
         End If
 
