@@ -70,7 +70,7 @@ Partial Friend Class Avvio_Cambi
             If CheckBox4.Checked = True Then
                 If IsNt(DataGridCambi.Rows(DataGridCambi.CurrentRow.Index).Cells("id").Value) = False Then
                     id = DataGridCambi.Rows(DataGridCambi.CurrentRow.Index).Cells("id").Value
-                    sql = "Delete from cambi where id =" & id
+                    sql = "Delete from CambiDiretti where id =" & id
                     cn.Execute(sql)
                     RidimensionaTassiC()
                 End If
