@@ -344,6 +344,7 @@ Errore:
         rsComune.Close()
         rsComune = Nothing
         If IsNt(Posizione) Then
+            cn_temp.Close()
             MsgBox("Errore nel Backup")
             Exit Sub
         End If
