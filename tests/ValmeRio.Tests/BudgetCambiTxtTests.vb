@@ -75,7 +75,7 @@ Public Class BudgetCambiTxtTests
 
     ''' <summary>Runs a job answering its message boxes in turn, accepting the folder dialog it opens
     ''' and each file dialog with the next of the given files typed in its name box.</summary>
-    Private Shared Sub Dialoghi(lavoro As Action, file As String(), ParamArray risposte() As DialogResult)
+    Friend Shared Sub Dialoghi(lavoro As Action, file As String(), ParamArray risposte() As DialogResult)
         Dim n = 0, k = 0
         Dim t As New Timer With {.Interval = 300}
         AddHandler t.Tick, Sub()
