@@ -80,9 +80,9 @@ Friend Class Banche
 		
 		On Error Resume Next
 		C_Conto = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells.Item("idconto").Value
-		C_Progetto = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells.Item("idprogetto").Value
-		C_Sede = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells.Item("idsede").Value
-		C_Valuta = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells.Item("IdValuta").Value
+		C_Progetto = Val(DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells.Item("idprogetto").Value & "")
+		C_Sede = Val(DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells.Item("idsede").Value & "")
+		C_Valuta = Val(DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells.Item("IdValuta").Value & "")
 		
 		ITA = False
 		' ITA is set only for accounts whose group code ends in ".1". It enables the IBAN split in
