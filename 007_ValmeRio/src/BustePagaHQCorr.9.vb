@@ -85,7 +85,7 @@ Partial Friend Class BustePagaHQCorr
                     sql = sql & vbCrLf & " (idprogetto =  " & C_ProgettoRendiconto & ") "
                 End If
                 sql = sql & vbCrLf & " )"
-                sql = sql & vbCrLf & " AND NOT IdGruppi = 'C.IV.%'"
+                sql = sql & vbCrLf & " AND NOT IdGruppi LIKE 'C.IV.%'"
                 sql = sql & vbCrLf & " AND idMastro between 2 and 4"
                 sql = sql & vbCrLf & " ORDER BY NomeConto + ' ' + ContoReport"
             ElseIf BPNOption10.Checked = True Then
@@ -101,7 +101,7 @@ Partial Friend Class BustePagaHQCorr
                     sql = sql & C_ProgettoRendiconto
                 End If
                 sql = sql & vbCrLf & " )"
-                sql = sql & vbCrLf & " AND NOT IdGruppi = 'C.IV.%'"
+                sql = sql & vbCrLf & " AND NOT IdGruppi LIKE 'C.IV.%'"
                 sql = sql & vbCrLf & " AND idMastro between 2 and 4"
                 sql = sql & vbCrLf & " ORDER BY ContoReport + ' ' + NomeConto"
             ElseIf BPNOption11.Checked = True Then
@@ -117,7 +117,7 @@ Partial Friend Class BustePagaHQCorr
                     sql = sql & C_ProgettoRendiconto
                 End If
                 sql = sql & vbCrLf & " )"
-                sql = sql & vbCrLf & " AND NOT IdGruppi = 'C.IV.%'"
+                sql = sql & vbCrLf & " AND NOT IdGruppi LIKE 'C.IV.%'"
                 sql = sql & vbCrLf & " AND idMastro between 2 and 4"
                 sql = sql & vbCrLf & " ORDER BY NomeConto + ' ' + ContoReport"
             Else
@@ -132,7 +132,7 @@ Partial Friend Class BustePagaHQCorr
                     sql = sql & vbCrLf & " (idprogetto =  " & C_ProgettoRendiconto & ") "
                 End If
                 sql = sql & vbCrLf & " )"
-                sql = sql & vbCrLf & " AND NOT IdGruppi = 'C.IV.%'"
+                sql = sql & vbCrLf & " AND NOT IdGruppi LIKE 'C.IV.%'"
                 sql = sql & vbCrLf & " AND idMastro between 2 and 4"
                 sql = sql & vbCrLf & " ORDER BY NomeConto + ' ' + ContoReport"
             End If
