@@ -146,8 +146,6 @@ Partial Friend Class BustePagaHQ
             BPNDataBusta.Text = BPNData.Text
         End If
 
-        ' This runs unconditionally, so on every entry the slip date is replaced by BPNData.
-        BPNDataBusta.Text = BPNData.Text
         Dim BPNDataBuEnter As System.Windows.Forms.TextBox = BPNDataBusta
         BPNDataBuEnter.Select(0, Len(BPNDataBuEnter.Text))
         BPNDataBuEnter = Nothing
