@@ -359,7 +359,7 @@ ErrHandler:
 			
 			
 			' After the list is reloaded, the box text is set back to the current creditor.
-			Me.DcCreditore.Text = CaricaValore("contatti", "nomesocietà", "idcontatto", C_Creditore)
+			Me.DcCreditore.Text = CaricaValore("contatti", "NomeSocietà + ' ' + Badge", "idcontatto", C_Creditore)
 			
 		End If
 		
@@ -376,7 +376,7 @@ ErrHandler:
 			
 			On Error Resume Next
 			
-			Me.DcCreditore.Text = CaricaValore("contatti", "nomesocietà", "idcontatto", C_Creditore)
+			Me.DcCreditore.Text = CaricaValore("contatti", "NomeSocietà + ' ' + Badge", "idcontatto", C_Creditore)
 			
 		End If
 		
