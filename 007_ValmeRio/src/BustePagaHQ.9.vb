@@ -15,7 +15,7 @@ Partial Friend Class BustePagaHQ
             sql = sql & vbCrLf & " ORDER BY NomeSocietà  + ' ' + Badge"
             CaricaCB2(DcCreditore, sql, "nomesocietà", "idcontatto")
             On Error Resume Next
-            DcCreditore.Text = CaricaValore("contatti", "nomesocietà", "idcontatto", C_Creditore)
+            DcCreditore.Text = CaricaValore("contatti", "NomeSocietà + ' ' + Badge", "idcontatto", C_Creditore)
         End If
         If eventArgs.KeyCode = System.Windows.Forms.Keys.F9 And eventArgs.Shift = 0 Then
             sql = "SELECT  "
@@ -25,7 +25,7 @@ Partial Friend Class BustePagaHQ
             sql = sql & vbCrLf & " ORDER BY NomeSocietà  + ' ' + Badge"
             CaricaCB2(DcCreditore, sql, "nomesocietà", "idcontatto")
             On Error Resume Next
-            DcCreditore.Text = CaricaValore("contatti", "nomesocietà", "idcontatto", C_Creditore)
+            DcCreditore.Text = CaricaValore("contatti", "NomeSocietà + ' ' + Badge", "idcontatto", C_Creditore)
         End If
         If eventArgs.KeyCode = System.Windows.Forms.Keys.F3 And eventArgs.Shift = 0 Then
             Ripeti = True
