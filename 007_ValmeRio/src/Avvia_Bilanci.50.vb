@@ -283,6 +283,10 @@ Partial Class Avvia_Bilanci
             Me.Cursor = Cursors.Default
         Else 'Estrazione per Sede
 
+            ' The column titles go on the row after the last heading line, and the data below them.
+            Riga = Riga + 1
+            A1 = "A" & (Riga + 1)
+
             ' An empty branch is replaced by 0 before it reaches the branch reports below.
             If IsNt(C_Sede) = True Then
                 C_Sede = 0
