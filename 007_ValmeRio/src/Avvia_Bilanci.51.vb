@@ -72,9 +72,9 @@ Partial Class Avvia_Bilanci
             MyXl.Application.Cells(Rig, 1).Value = "Currency " & CaricaValore("valute", "descrizione", "id", Id_Valuta)
         End If
 
-        ' AR is the first cell below the last header line, where the recordset export starts. Rig
-        ' still holds that last header row.
-        AR = "A" & CStr(Rig + 1)
+        ' Rig still holds the last header row. The column titles go on the row below it, and AR,
+        ' where the recordset export starts, is the row after the titles.
+        AR = "A" & CStr(Rig + 2)
 
         If Not IsNt(C_Progetto) Then
             If Not IsNt(Id_Area) Then
@@ -102,17 +102,17 @@ Partial Class Avvia_Bilanci
             ' branch.
             If Not IsNt(Id_Area) Then
                 StampaBilancioBisValuta(DataInizio.Text, DataFine.Text, C_Sede, "Euro", False, False)
-                EsportaBilAdOInXls(AR, Rig)
+                EsportaBilAdOInXls(AR, Rig + 1)
             Else
                 If Not IsNt(C_Sede) Then
                     StampaBilancioBisValuta(DataInizio.Text, DataFine.Text, C_Sede, "Euro", False, False)
-                    EsportaBilAdOInXls(AR, Rig)
+                    EsportaBilAdOInXls(AR, Rig + 1)
                 Else
                     ' With no project, area or branch, the complete table is rebuilt and loaded
                     ' with every filter.
                     CreaTabellaBilanci()
                     CaricaValoriBilanci("Euro", DataInizio.Text, DataFine.Text, False, Check3.CheckState, Check7.CheckState, C_Stato, C_Progetto, C_Sede, C_Donor, C_Coord, True)
-                    EsportaBilAdOComplInXls(AR, Rig)
+                    EsportaBilAdOComplInXls(AR, Rig + 1)
                 End If
             End If
         End If
