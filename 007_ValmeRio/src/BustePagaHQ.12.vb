@@ -24,9 +24,7 @@ errore:
         MsgBox(Err.Description)
         SalvaInTxtComando((sql))
 
-        ' Resume Next continues with the statement after the one that failed, so later steps run
-        ' on a partly updated table.
-        Resume Next
+        Exit Sub
     End Sub
     Private Sub BPNRipartisci()
         On Error GoTo errore
