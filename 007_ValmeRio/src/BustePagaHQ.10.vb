@@ -86,7 +86,7 @@ Partial Friend Class BustePagaHQ
                     sql = sql & vbCrLf & " (idprogetto =  " & C_ProgettoRendiconto & ") "
                 End If
                 sql = sql + vbCrLf + " )"
-                sql = sql & vbCrLf & " AND NOT IdGruppi = 'C.IV.%'"
+                sql = sql & vbCrLf & " AND NOT IdGruppi LIKE 'C.IV.%'"
                 sql = sql & vbCrLf & " AND idMastro between 2 and 4"
                 sql = sql & vbCrLf & " ORDER BY NomeConto + ' ' + ContoReport"
             ElseIf BPNOption10.Checked = True Then
@@ -102,7 +102,7 @@ Partial Friend Class BustePagaHQ
                     sql = sql & "" & C_ProgettoRendiconto
                 End If
                 sql = sql + vbCrLf + " )"
-                sql = sql & vbCrLf & " AND NOT IdGruppi = 'C.IV.%'"
+                sql = sql & vbCrLf & " AND NOT IdGruppi LIKE 'C.IV.%'"
                 sql = sql & vbCrLf & " AND idMastro between 2 and 4"
                 sql = sql & vbCrLf & " ORDER BY ContoReport + ' ' + NomeConto"
             ElseIf BPNOption11.Checked = True Then
@@ -118,7 +118,7 @@ Partial Friend Class BustePagaHQ
                     sql = sql & "" & C_ProgettoRendiconto
                 End If
                 sql = sql + vbCrLf + " )"
-                sql = sql & vbCrLf & " AND NOT IdGruppi = 'C.IV.%'"
+                sql = sql & vbCrLf & " AND NOT IdGruppi LIKE 'C.IV.%'"
                 sql = sql & vbCrLf & " AND idMastro between 2 and 4"
                 sql = sql & vbCrLf & " ORDER BY NomeConto + ' ' + ContoReport"
             Else
@@ -133,7 +133,7 @@ Partial Friend Class BustePagaHQ
                     sql = sql & vbCrLf & " (idprogetto =  " & C_ProgettoRendiconto & ") "
                 End If
                 sql = sql + vbCrLf + " )"
-                sql = sql & vbCrLf & " AND NOT IdGruppi = 'C.IV.%'"
+                sql = sql & vbCrLf & " AND NOT IdGruppi LIKE 'C.IV.%'"
                 sql = sql & vbCrLf & " AND idMastro between 2 and 4"
                 sql = sql & vbCrLf & " ORDER BY NomeConto + ' ' + ContoReport"
             End If
