@@ -101,8 +101,9 @@ Partial Friend Class BustePagaHQCorr
         End If
         Dim C_rif As String = ""
         C_rif = DGBustaPaga.Rows(PosDgv1).Cells(C_ind).Value
-        ' Numeric text is passed through Decimal before saving, so "007" is stored as "7".
-        If IsNumeric(C_rif) Then
+        ' Numeric text is passed through Decimal before saving, except for Description, Ref_Nr and
+        ' NrPr, so a reference typed as "007" is saved as typed.
+        If IsNumeric(C_rif) And Not (C_ind = "Description" Or C_ind = "Ref_Nr" Or C_ind = "NrPr") Then
             Dim lValore As Decimal
             lValore = C_rif
             C_rif = lValore
@@ -158,8 +159,8 @@ Partial Friend Class BustePagaHQCorr
             End With
 
         End If
-        ' From here on, errors are ignored, so a failed open or update on the text columns still
-        ' goes on to recalculation.
+        ' From here on, errors let execution go on, and a failed open or update on the text
+        ' columns is checked before recalculation.
         On Error Resume Next
         If C_ind Like "Description" Then
             Dim C_Dscr As String
@@ -227,6 +228,13 @@ Partial Friend Class BustePagaHQCorr
 
             End With
 
+        End If
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Err.Clear()
+            DGBustaPaga.Rows(PosDgv1).Cells(C_ind).Value = SalvaValore
+            SalvaValore = ""
+            Exit Sub
         End If
         ' Quantita has no block after its own save, so it reaches this point too. The balance is
         ' computed after the lines are refreshed.
