@@ -119,18 +119,18 @@ Partial Class BustePagaHQCorr
 					cn.Execute(sql)
 
 				Else
-					' CMat is an Integer, so the rate is rounded to a whole number and its text in
-					' the SQL has no decimal separator. For example, 110000 from T_Cambio gives
-					' 1100, and 550.00 becomes ROUND(550*10000/1100,2) = 5000.00. CMat must not be
-					' zero, or the statement fails.
-					Dim CMat As Integer
+					' CMat is a Double, so the rate keeps its decimals after dividing by 100, and its
+					' text in the SQL is written with the invariant culture, without a decimal comma.
+					' For example, 110000 from T_Cambio gives 1100, and 550.00 becomes
+					' ROUND(550*10000/1100,2) = 5000.00. CMat must not be zero, or the statement fails.
+					Dim CMat As Double
 					CMat = T_Cambio(ValutaIdeale.F_ValutaIso(C_Valuta), BPNDataBusta.Text)
 					CMat = CMat / 100
 					If CMat = 0 Then Err.Raise(11)
 
 					sql = "UPDATE TempLggBusta" & NomePc
-					sql = sql & vbCrLf & " SET EuroDepositi=ROUND(ImportoDepositi*10000/" & CMat & ",2)"
-					sql = sql & vbCrLf & " , EuroPrelievi=ROUND(ImportoPrelievi*10000/" & CMat & ",2)"
+					sql = sql & vbCrLf & " SET EuroDepositi=ROUND(ImportoDepositi*10000/" & CMat.ToString(System.Globalization.CultureInfo.InvariantCulture) & ",2)"
+					sql = sql & vbCrLf & " , EuroPrelievi=ROUND(ImportoPrelievi*10000/" & CMat.ToString(System.Globalization.CultureInfo.InvariantCulture) & ",2)"
 					cn.Execute(sql)
 				End If
 				' This selects the existing employee line: a contact line whose description starts
