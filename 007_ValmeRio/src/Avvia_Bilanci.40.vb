@@ -204,8 +204,8 @@ Partial Friend Class Avvia_Bilanci
     End If
 
 
-		' BExcl is grouped so that HAVING can test it. P.IdValuta is grouped here but not in the
-		' local-only view, so this view gives one row per currency for each account group.
+		' BExcl is grouped so that HAVING can test it. P.IdValuta is grouped here and in the
+		' local-only view, so both give one row per currency for each account group.
 		SS = SS & vbCrLf & " GROUP BY "
 		SS = SS & vbCrLf & " OrdineBilancio.Ordine, "
 		SS = SS & vbCrLf & " OrdineBilancio.IDMacro, "
@@ -283,6 +283,7 @@ Partial Friend Class Avvia_Bilanci
     If Not IsNothing.IsNt(C_Stato) Then
       SS = SS & vbCrLf & ", " & C_Stato & " as IdStato"
     End If
+    SS = SS & vbCrLf & ", P.IdValuta"
 
 
     SS = SS & vbCrLf & "         FROM  gruppicoge INNER JOIN"
@@ -400,6 +401,7 @@ Partial Friend Class Avvia_Bilanci
     SS = SS & vbCrLf & " gruppicoge.Dettagli"
 
     SS = SS & vbCrLf & ", gruppicoge.BExcl"
+    SS = SS & vbCrLf & ", P.IdValuta"
 
     SS = SS & vbCrLf & " HAVING  ((Sum(Eurodepositi-EuroPrelievi) <>0) OR (Sum(Eurodepositi-EuroPrelievi) =0 and NOT BExcl =1))"
     SS = SS & vbCrLf & " )"
@@ -412,8 +414,8 @@ Partial Friend Class Avvia_Bilanci
     cn.Execute(SS)
     On Error GoTo L0
     ' The left join keeps every row of the full view. A group with no local entries shows 0 for
-    ' ValutaLoco and SaldoLoco, not NULL. Rows are matched on Ordine, IDMacro, IdGruppi and
-    ' contoreport, so those four columns must stay in both views.
+    ' ValutaLoco and SaldoLoco, not NULL. Rows are matched on Ordine, IDMacro, IdGruppi,
+    ' contoreport and IdValuta, so those five columns must stay in both views.
     SS = "Create view EstrazioneBilancioProgetto as ("
     SS = SS & vbCrLf & " SELECT "
     SS = SS & vbCrLf & " EstrazioneBilancioProgettoCompl.IsoValuta"
@@ -438,11 +440,13 @@ Partial Friend Class Avvia_Bilanci
     SS = SS & vbCrLf & " , case when EstrazioneBilancioProgettoSoloLoco.ValutaLoco IS NULL THEN 0 ELSE EstrazioneBilancioProgettoSoloLoco.ValutaLoco END AS ValutaLoco"
     SS = SS & vbCrLf & " , case when EstrazioneBilancioProgettoSoloLoco.SaldoLoco IS NULL THEN 0 ELSE EstrazioneBilancioProgettoSoloLoco.SaldoLoco END as SaldoLoco"
     SS = SS & vbCrLf & " , EstrazioneBilancioProgettoCompl.Id_sede"
+    SS = SS & vbCrLf & " , EstrazioneBilancioProgettoCompl.IdValuta"
     SS = SS & vbCrLf & " FROM  EstrazioneBilancioProgettoCompl LEFT  JOIN"
     SS = SS & vbCrLf & " EstrazioneBilancioProgettoSoloLoco ON EstrazioneBilancioProgettoCompl.Ordine = EstrazioneBilancioProgettoSoloLoco.Ordine AND"
     SS = SS & vbCrLf & " EstrazioneBilancioProgettoCompl.IDMacro = EstrazioneBilancioProgettoSoloLoco.IDMacro AND"
     SS = SS & vbCrLf & " EstrazioneBilancioProgettoCompl.IdGruppi = EstrazioneBilancioProgettoSoloLoco.IdGruppi AND"
-    SS = SS & vbCrLf & " EstrazioneBilancioProgettoCompl.contoreport = EstrazioneBilancioProgettoSoloLoco.contoreport "
+    SS = SS & vbCrLf & " EstrazioneBilancioProgettoCompl.contoreport = EstrazioneBilancioProgettoSoloLoco.contoreport AND"
+    SS = SS & vbCrLf & " EstrazioneBilancioProgettoCompl.IdValuta = EstrazioneBilancioProgettoSoloLoco.IdValuta "
     SS = SS & vbCrLf & " )"
 
 
