@@ -45,6 +45,7 @@ Partial Class BustePagaHQ
 
             Else
                 If IsNt(Quantita1) Then
+                    DGBustaPaga.Rows(PosDgv1).Cells(NomeColonna).Value = 1
                     sql = " Update TempLggBusta" & NomePc
                     sql = sql & " SET " & NomeColonna & " = 1"
                     sql = sql & vbCrLf & " where  idTransazione=" _
