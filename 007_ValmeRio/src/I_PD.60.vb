@@ -109,7 +109,7 @@ Partial Friend Class I_PD
 					End If 
 					sql = sql & vbCrLf & " )" 
 					sql = sql & vbCrLf & " and NOT EXISTS(SELECT IdConto FROM tipoanagrafica where idconto = conti.idConto)"
-					sql = sql & vbCrLf & " AND NOT IdGruppi = 'C.IV.%'"
+					sql = sql & vbCrLf & " AND NOT IdGruppi LIKE 'C.IV.%'"
 					sql = sql & vbCrLf & " AND idMastro between 2 and 4" 
 					
                     sql = sql & vbCrLf & " AND (NomeConto like '%" & Replace(BP24DCBItem.Text, "'", "''") & "%'"
@@ -130,7 +130,7 @@ Partial Friend Class I_PD
 						End If 
 						sql = sql & vbCrLf & " )" 
 						sql = sql & vbCrLf & " and NOT EXISTS(SELECT IdConto FROM tipoanagrafica where idconto = conti.idConto)"
-						sql = sql & vbCrLf & " AND NOT IdGruppi = 'C.IV.%'"
+						sql = sql & vbCrLf & " AND NOT IdGruppi LIKE 'C.IV.%'"
 						sql = sql & vbCrLf & " AND idMastro between 2 and 4" 
 						
                         sql = sql & vbCrLf & " AND (NomeConto like '%" & Replace(BP24DCBItem.Text, "'", "''") & "%'"
@@ -151,7 +151,7 @@ Partial Friend Class I_PD
 							End If 
 							sql = sql & vbCrLf & " )" 
 							sql = sql & vbCrLf & " and NOT EXISTS(SELECT IdConto FROM tipoanagrafica where idconto = conti.idConto)"
-							sql = sql & vbCrLf & " AND NOT IdGruppi = 'C.IV.%'"
+							sql = sql & vbCrLf & " AND NOT IdGruppi LIKE 'C.IV.%'"
 							sql = sql & vbCrLf & " AND idMastro between 2 and 4" 
 							
                             sql = sql & vbCrLf & " AND (NomeConto like '%" & Replace(BP24DCBItem.Text, "'", "''") & "%'"
@@ -170,7 +170,7 @@ Partial Friend Class I_PD
 							End If 
 							sql = sql & vbCrLf & " )" 
 							sql = sql & vbCrLf & " and NOT EXISTS(SELECT IdConto FROM tipoanagrafica where idconto = conti.idConto)"
-							sql = sql & vbCrLf & " AND NOT IdGruppi = 'C.IV.%'"
+							sql = sql & vbCrLf & " AND NOT IdGruppi LIKE 'C.IV.%'"
 							sql = sql & vbCrLf & " AND idMastro between 2 and 4" 
 							
                             sql = sql & vbCrLf & " AND (NomeConto like '%" & Replace(BP24DCBItem.Text, "'", "''") & "%'"

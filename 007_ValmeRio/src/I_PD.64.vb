@@ -480,7 +480,7 @@ Partial Friend Class I_PD
 				
 				sql = sql & vbCrLf & " )"
 				
-				sql = sql & vbCrLf & " AND NOT IdGruppi = 'C.IV.%'"
+				sql = sql & vbCrLf & " AND NOT IdGruppi LIKE 'C.IV.%'"
 				sql = sql & vbCrLf & " AND idMastro between 2 and 4"
 				
 				sql = sql & vbCrLf & " ORDER BY NomeConto + ' ' + ContoReport"
@@ -501,7 +501,7 @@ Partial Friend Class I_PD
 				End If
 				sql = sql & vbCrLf & " )"
 				
-				sql = sql & vbCrLf & " AND NOT IdGruppi = 'C.IV.%'"
+				sql = sql & vbCrLf & " AND NOT IdGruppi LIKE 'C.IV.%'"
 				sql = sql & vbCrLf & " AND idMastro between 2 and 4"
 				
 				sql = sql & vbCrLf & " ORDER BY ContoReport + ' ' + NomeConto"
@@ -522,7 +522,7 @@ Partial Friend Class I_PD
 				End If
 				sql = sql & vbCrLf & " )"
 				
-				sql = sql & vbCrLf & " AND NOT IdGruppi = 'C.IV.%'"
+				sql = sql & vbCrLf & " AND NOT IdGruppi LIKE 'C.IV.%'"
 				sql = sql & vbCrLf & " AND idMastro between 2 and 4"
 				
 				sql = sql & vbCrLf & " ORDER BY NomeConto + ' ' + ContoReport"
@@ -544,7 +544,7 @@ Partial Friend Class I_PD
 				
 				sql = sql & vbCrLf & " )"
 				
-				sql = sql & vbCrLf & " AND NOT IdGruppi = 'C.IV.%'"
+				sql = sql & vbCrLf & " AND NOT IdGruppi LIKE 'C.IV.%'"
 				sql = sql & vbCrLf & " AND idMastro between 2 and 4"
 				
 				sql = sql & vbCrLf & " ORDER BY NomeConto + ' ' + ContoReport"
