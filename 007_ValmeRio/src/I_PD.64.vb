@@ -269,7 +269,7 @@ Partial Friend Class I_PD
 			
 			If Not IsNt(N_transizioneRipartita) Then
 				
-				If MsgBox(S_AskDistr, vbCritical + vbYesNo + vbQuestion) = MsgBoxResult.Yes Then
+				If MsgBox(S_AskDistr, vbYesNo + vbQuestion) = MsgBoxResult.Yes Then
 					
 					TreatForms.LoadForm("m_Ripartisci", True)
 					

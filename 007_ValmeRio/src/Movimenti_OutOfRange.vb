@@ -65,7 +65,7 @@ Partial Friend Class Movimenti_OutOfRange
         ' Errore is cleared before the split form is loaded. This form is hidden only if Errore is
         ' still False after LoadForm returns.
         Errore = False
-        If MsgBox(S_AskDistrRiga(), MsgBoxStyle.Critical + MsgBoxStyle.YesNo + MsgBoxStyle.Question) = MsgBoxResult.No Then
+        If MsgBox(S_AskDistrRiga(), MsgBoxStyle.YesNo + MsgBoxStyle.Question) = MsgBoxResult.No Then
             LoadForm("m_Ripartisci", True)
         Else
             LoadForm("M_Partitadoppia_Ripartisci", True)
