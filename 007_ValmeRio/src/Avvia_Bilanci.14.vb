@@ -99,9 +99,9 @@ Partial Friend Class Avvia_Bilanci
         Sql = Sql & vbCrLf & " and ABO.idAreaBil >3"
         Sql = Sql & vbCrLf & " ))  "
         If Not IsNt(C_Sede) Then
-            Sql = Sql & vbCrLf & ", " & C_Sede & " as idSedeCompetenza"
+            Sql = Sql & vbCrLf & " and (P.idsedecompetenza =  " & C_Sede & ")"
         ElseIf Not IsNt(C_Coord) Then
-            Sql = Sql & vbCrLf & ", " & C_Coord & " as idSedeCompetenza"
+            Sql = Sql & vbCrLf & " and (P.idsedecompetenza =  " & C_Coord & ")"
         End If
 
 
@@ -416,7 +416,7 @@ Partial Friend Class Avvia_Bilanci
         ' Error trapping is restored before the CREATE, so a failing view definition reaches the
         ' caller instead of being skipped. RefreshLinks runs only after the CREATE succeeds.
         On Error GoTo 0
-        EseguiSqlComm(Sql)
+        cn.Execute(Sql)
         RefreshLinks()
         Exit Sub
 

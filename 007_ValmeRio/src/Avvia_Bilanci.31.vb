@@ -25,11 +25,11 @@ Partial Friend Class Avvia_Bilanci
         'calcolo
 
         If Check8.CheckState = CheckState.Unchecked Then
-            Stringa = "=SOMMA(C" & rigInizio & ":C" & Rig & ")-SOMMA(D" & rigInizio & ":D" & Rig & ")"
+            Stringa = "=SUM(C" & rigInizio & ":C" & Rig & ")-SUM(D" & rigInizio & ":D" & Rig & ")"
             P = 5
         Else
             P = 6
-            Stringa = "=SOMMA(D" & rigInizio & ":D" & Rig & ")-SOMMA(E" & rigInizio & ":E" & Rig & ")"
+            Stringa = "=SUM(D" & rigInizio & ":D" & Rig & ")-SUM(E" & rigInizio & ":E" & Rig & ")"
         End If
 
         MyXl.Application.Cells(Rig, P).Value = Stringa
@@ -275,10 +275,15 @@ Partial Friend Class Avvia_Bilanci
                     & vbCrLf & ", G.Dettagli "
 
         End Select
-        ' This test always uses DareBLoco minus AvereBLoco, whichever pair BCurr selected. Groups
+        ' This test uses the same pair that BCurr selected for the columns. Groups
         ' that net to zero in that pair are dropped.
-        sql = sql _
-            & vbCrLf & " HAVING  not SUM(P.DareBLoco) - SUM(P.AvereBLoco)=0 "
+        If BCurr Then
+            sql = sql _
+                & vbCrLf & " HAVING  not SUM(P.DareBLoco) - SUM(P.AvereBLoco)=0 "
+        Else
+            sql = sql _
+                & vbCrLf & " HAVING  not SUM(P.Eurodepositi) - SUM(P.Europrelievi)=0 "
+        End If
 
         sql = sql _
             & vbCrLf & " Order BY " _

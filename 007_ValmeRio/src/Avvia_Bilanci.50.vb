@@ -84,6 +84,8 @@ Partial Class Avvia_Bilanci
 
                 'Titoli colonne
 
+                Riga = Riga + 1
+                A1 = "A" & (Riga + 1)
                 Dim Colonna As Integer = 0
                 Colonna = Colonna + 1
                 MyXl.Application.Cells(Riga, Colonna).Value = "Quadro Bil."
@@ -184,6 +186,8 @@ Partial Class Avvia_Bilanci
 
                 'Titoli colonne
 
+                Riga = Riga + 1
+                A1 = "A" & (Riga + 1)
                 Dim Colonna As Integer = 0
                 Colonna = Colonna + 1
                 MyXl.Application.Cells(Riga, Colonna).Value = "Quadro Bil."
@@ -278,6 +282,10 @@ Partial Class Avvia_Bilanci
 
             Me.Cursor = Cursors.Default
         Else 'Estrazione per Sede
+
+            ' The column titles go on the row after the last heading line, and the data below them.
+            Riga = Riga + 1
+            A1 = "A" & (Riga + 1)
 
             ' An empty branch is replaced by 0 before it reaches the branch reports below.
             If IsNt(C_Sede) = True Then

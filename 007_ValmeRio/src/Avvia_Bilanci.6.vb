@@ -91,9 +91,8 @@ Partial Class Avvia_Bilanci
         sql = sql & vbCrLf & " ORDER BY"
         sql = sql & vbCrLf & " IsoValuta, Inizio, Fine, Ordine,   IDMacro, IdAreaBil, IdProgettoRendiconto,  IdGruppi,  Contoreport,  Saldo"
 L0:
-        ' If Open raises, control returns to L0 and the same Open runs again, with no limit on the
-        ' number of tries.
-        On Error GoTo L0
+        ' If Open raises, ErrApertura shows the error and leaves the routine.
+        On Error GoTo ErrApertura
         rrcd2.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         ' From here until the next On Error, failing statements are passed over silently. For
         ' example, a field write on an rrcd1 with no current record changes nothing.
@@ -128,7 +127,7 @@ L0:
             Do Until rrcd2.EOF
                 ' A key change closes the previous group. Its running subtotal is written on that
                 ' group's last row, then the totals reset.
-                If Not MemIdGruppi = rrcd2.Fields("IdGruppi").Value Then
+                If Not MemIdGruppi = rrcd2.Fields("IdGroup").Value Then
                     sql = "select * from BilancioSezioniContra "
 
                     sql = sql & vbCrLf & " where idgroup like '" & TestoSql(MemIdGruppi) & "' "
@@ -282,11 +281,13 @@ L0:
 
         ' Credit-side pass. Extraction rows with idmacro 2 fill the A columns of the idmacro 1
         ' rows.
+        ' IdGruppi of the previous credit row, used to label the subtotal row of a closing group.
+        Dim memIdGruppiA As Object = Nothing
         sql = "select * from EstrazioneBilancioRpt where idmacro = 2"
         sql = sql & vbCrLf & " ORDER BY"
         sql = sql & vbCrLf & " IsoValuta, Inizio, Fine, Ordine,   IDMacro, IdAreaBil, IdProgettoRendiconto,  IdGruppi,  Contoreport,  Saldo"
 L1:
-        On Error GoTo L1
+        On Error GoTo ErrApertura
         rrcd2.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         On Error Resume Next
         If Not rrcd2.EOF Then
@@ -309,7 +310,7 @@ L1:
 
 
             Do Until rrcd2.EOF
-                If Not MemIdGruppi = rrcd2.Fields("IdGruppi").Value Then
+                If Not MemIdGruppi = rrcd2.Fields("IdGroup").Value Then
                     sql = "select * from BilancioSezioniContra "
 
                     sql = sql & vbCrLf & " where idgroup like '" & TestoSql(MemIdGruppi) & "' "
@@ -343,7 +344,7 @@ L1:
                         rrcd1.Fields("idprogettorendiconto").Value = 10000001
 
                         rrcd1.Fields("IDMacroContiCogeD").Value = 3
-                        rrcd1.Fields("idgruppia").Value = rrcd2.Fields("IdGruppi").Value
+                        rrcd1.Fields("idgruppia").Value = memIdGruppiA
                         rrcd1.Fields("IdGroup").Value = MemIdGruppi
 
 
@@ -428,6 +429,7 @@ L1:
                 ImportoSottocontoA += rrcd2.Fields("saldo").Value * -1
                 ImportoContoA += rrcd2.Fields("saldo").Value * -1
                 ImportoMastroA += rrcd2.Fields("saldo").Value * -1
+                memIdGruppiA = rrcd2.Fields("IdGruppi").Value
 
 
                 rrcd1.Update()
@@ -446,11 +448,10 @@ L1:
 
             sql = "select * from BilancioSezioniContra "
 
-            ' The final credit subtotal is found by idgruppid and a credit macro of 2, not by
-            ' idgroup as inside the loop.
-            sql = sql & vbCrLf & " where idgruppid like '" & TestoSql(MemIdGruppi) & "' "
+            ' The final credit subtotal is found by idgroup and idmacro 1, as inside the loop.
+            sql = sql & vbCrLf & " where idgroup like '" & TestoSql(MemIdGruppi) & "' "
 
-            sql = sql & vbCrLf & " and idmacroconticogea = 2 order by id "
+            sql = sql & vbCrLf & " and idmacro = 1 order by id "
 
             rrcd1.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
@@ -486,7 +487,7 @@ L1:
         sql = sql & vbCrLf & " ORDER BY"
         sql = sql & vbCrLf & " IsoValuta, Inizio, Fine, Ordine,   IDMacro, IdAreaBil, IdProgettoRendiconto,  IdGruppi,  Contoreport,  Saldo"
 L2:
-        On Error GoTo L2
+        On Error GoTo ErrApertura
         rrcd2.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         On Error Resume Next
         ' From here this pass runs under L4 instead of Resume Next. A write on an empty rrcd1
@@ -547,7 +548,7 @@ L2:
                         rrcd1.Fields("IdMacro").Value = 2
                         rrcd1.Fields("ordine").Value = 2
 
-                        rrcd1.Fields("IdGroup").Value = MemIdGroup
+                        rrcd1.Fields("IdGroup").Value = MemIdGruppi
 
                         rrcd1.Fields("IsoValuta").Value = rrcd2.Fields("IsoValuta").Value
 
@@ -617,7 +618,7 @@ L2:
                             rrcd1.Fields("IdMacro").Value = 2
                             rrcd1.Fields("ordine").Value = 2
 
-                            rrcd1.Fields("IdGroup").Value = MemIdGroup
+                            rrcd1.Fields("IdGroup").Value = MemIdGruppi
 
                             rrcd1.Fields("IsoValuta").Value = rrcd2.Fields("IsoValuta").Value
 
@@ -685,7 +686,7 @@ L2:
                         rrcd1.Fields("IdMacro").Value = 2
                         rrcd1.Fields("ordine").Value = 2
 
-                        rrcd1.Fields("IdGroup").Value = MemIdGroup
+                        rrcd1.Fields("IdGroup").Value = MemIdGruppi
 
                         rrcd1.Fields("IsoValuta").Value = rrcd2.Fields("IsoValuta").Value
 
@@ -811,7 +812,7 @@ L2:
                 rrcd1.Fields("IdMacro").Value = 2
                 rrcd1.Fields("ordine").Value = 2
 
-                rrcd1.Fields("IdGroup").Value = MemIdGroup
+                rrcd1.Fields("IdGroup").Value = MemIdGruppi
 
                 rrcd1.Fields("IsoValuta").Value = rrcd2.Fields("IsoValuta").Value
 
@@ -856,7 +857,7 @@ L2:
         sql = sql & vbCrLf & " ORDER BY"
         sql = sql & vbCrLf & " IsoValuta, Inizio, Fine, Ordine,   IDMacro, IdAreaBil, IdProgettoRendiconto,  IdGruppi,  Contoreport,  Saldo"
 L3:
-        On Error GoTo L3
+        On Error GoTo ErrApertura
         rrcd2.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         On Error Resume Next
         If Not rrcd2.EOF Then
@@ -908,7 +909,7 @@ L3:
                         rrcd1.Fields("IdMacro").Value = 2
                         rrcd1.Fields("ordine").Value = 2
 
-                        rrcd1.Fields("IdGroup").Value = MemIdGroup
+                        rrcd1.Fields("IdGroup").Value = MemIdGruppi
 
                         rrcd1.Fields("IsoValuta").Value = rrcd2.Fields("IsoValuta").Value
 
@@ -974,7 +975,7 @@ L3:
                         rrcd1.Fields("IdMacro").Value = 2
                         rrcd1.Fields("ordine").Value = 2
 
-                        rrcd1.Fields("IdGroup").Value = MemIdGroup
+                        rrcd1.Fields("IdGroup").Value = MemIdGruppi
 
                         rrcd1.Fields("IsoValuta").Value = rrcd2.Fields("IsoValuta").Value
 
@@ -1034,7 +1035,7 @@ L3:
                         rrcd1.Fields("IdMacro").Value = 2
                         rrcd1.Fields("ordine").Value = 2
 
-                        rrcd1.Fields("IdGroup").Value = MemIdGroup
+                        rrcd1.Fields("IdGroup").Value = MemIdGruppi
 
                         rrcd1.Fields("IsoValuta").Value = rrcd2.Fields("IsoValuta").Value
 
@@ -1177,7 +1178,7 @@ L3:
                 rrcd1.Fields("IdMacro").Value = 2
                 rrcd1.Fields("ordine").Value = 2
 
-                rrcd1.Fields("IdGroup").Value = MemIdGroup
+                rrcd1.Fields("IdGroup").Value = MemIdGruppi
 
                 rrcd1.Fields("IsoValuta").Value = rrcd2.Fields("IsoValuta").Value
 
@@ -1231,7 +1232,7 @@ L3:
         sql = sql & vbCrLf & " LEFT(IdGruppiD, 1)"
         sql = sql & vbCrLf & " HAVING      (IDMacroContiCogeD = 3) AND (NOT (SUM(ImportoD) IS NULL))"
 
-        On Error GoTo L1
+        On Error GoTo ErrApertura
         rrcd2.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         On Error Resume Next
 
@@ -1256,6 +1257,10 @@ L3:
                 sql = "select * from BilancioSezioniContra where idgruppiD like '" & TestoSql(rrcd2.Fields("IdGruppi").Value) & "T' "
 
                 .Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+                If .EOF Then
+                    .AddNew()
+                    .Fields("idgruppiD").Value = rrcd2.Fields("IdGruppi").Value & "T"
+                End If
 
                 .Fields("ImportoContoD").Value = rrcd2.Fields("saldo").Value
 
@@ -1283,9 +1288,8 @@ L3:
         sql = sql & vbCrLf & " IDMacroContiCogeA,"
         sql = sql & vbCrLf & " IdAreaBil,"
         sql = sql & vbCrLf & " IdProgettoRendiconto,"
-        ' The grouping key comes from IdGruppiD even for the credit totals. The write below
-        ' matches it against idgruppia.
-        sql = sql & vbCrLf & " LEFT(IdGruppiD, 1) AS IdGruppi,"
+        ' The grouping key comes from IdGruppiA, the column the write below matches it against.
+        sql = sql & vbCrLf & " LEFT(IdGruppiA, 1) AS IdGruppi,"
         sql = sql & vbCrLf & " SUM(ImportoSottocontoA) As Saldo"
 
         sql = sql & vbCrLf & " From BilancioSezioniContra"
@@ -1293,10 +1297,10 @@ L3:
         sql = sql & vbCrLf & " IDMacroContiCogeA,"
         sql = sql & vbCrLf & " IdAreaBil,"
         sql = sql & vbCrLf & " IdProgettoRendiconto,"
-        sql = sql & vbCrLf & " LEFT(IdGruppiD, 1)"
+        sql = sql & vbCrLf & " LEFT(IdGruppiA, 1)"
         sql = sql & vbCrLf & " HAVING      (IDMacroContiCogeA = 2) AND (NOT (SUM(ImportoA) IS NULL))"
 
-        On Error GoTo L1
+        On Error GoTo ErrApertura
         rrcd2.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         On Error Resume Next
 
@@ -1317,6 +1321,10 @@ L3:
                 sql = "select * from BilancioSezioniContra where idgruppia like '" & TestoSql(rrcd2.Fields("IdGruppi").Value) & "T' "
 
                 .Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+                If .EOF Then
+                    .AddNew()
+                    .Fields("idgruppiA").Value = rrcd2.Fields("IdGruppi").Value & "T"
+                End If
 
                 .Fields("ImportoContoA").Value = rrcd2.Fields("saldo").Value
 
@@ -1355,7 +1363,7 @@ L3:
         sql = sql & vbCrLf & " IdAreaBil,"
         sql = sql & vbCrLf & " IdProgettoRendiconto"
         sql = sql & vbCrLf & " HAVING      (IDMacroContiCogeD = 4) AND (NOT (SUM(ImportoD) IS NULL))"
-        On Error GoTo L1
+        On Error GoTo ErrApertura
         rrcd2.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         On Error Resume Next
 
@@ -1411,7 +1419,7 @@ L3:
         sql = sql & vbCrLf & " IdAreaBil,"
         sql = sql & vbCrLf & " IdProgettoRendiconto"
         sql = sql & vbCrLf & " HAVING      (IDMacroContiCogeA = 1) AND (NOT (SUM(ImportoA) IS NULL))"
-        On Error GoTo L1
+        On Error GoTo ErrApertura
         rrcd2.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         On Error Resume Next
         If Not rrcd2.EOF Then
@@ -1510,6 +1518,9 @@ L3:
 
 
         ' Keeps normal flow out of the L4 handler.
+        Exit Sub
+ErrApertura:
+        MsgBox(Err.Description)
         Exit Sub
 L4:
         ' 3021 is ADO's "no current record" error (BOF or EOF is true). Whichever recordset raised

@@ -7,8 +7,8 @@ Partial Friend Class Avvio_Cambi
     Inherits System.Windows.Forms.Form
 
     Private Sub DataGridCambi_KeyUp(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles DataGridCambi.KeyUp
-        ' All errors in this handler are ignored, and execution continues with the next statement.
-        On Error Resume Next
+        ' Errors in this handler show a message and stop the handler, so the grid is not reloaded.
+        On Error GoTo L0
 
         If DataGridCambi Is Nothing Then
             Exit Sub
@@ -32,6 +32,7 @@ Partial Friend Class Avvio_Cambi
             Next
 
         ElseIf eventArgs.KeyCode = Keys.D Then
+            If DataGridCambi.CurrentRow Is Nothing Then Exit Sub
 
 
             Dim id As Double
@@ -69,7 +70,7 @@ Partial Friend Class Avvio_Cambi
             If CheckBox4.Checked = True Then
                 If IsNt(DataGridCambi.Rows(DataGridCambi.CurrentRow.Index).Cells("id").Value) = False Then
                     id = DataGridCambi.Rows(DataGridCambi.CurrentRow.Index).Cells("id").Value
-                    sql = "Delete from cambi where id =" & id
+                    sql = "Delete from CambiDiretti where id =" & id
                     cn.Execute(sql)
                     RidimensionaTassiC()
                 End If
@@ -86,6 +87,10 @@ Partial Friend Class Avvio_Cambi
 
         Else
         End If
+        Exit Sub
+L0:
+        MsgBox(Err.Description)
+        SalvaInTxtComando(sql)
     End Sub
 
     ''' <summary>
@@ -168,7 +173,8 @@ Partial Friend Class Avvio_Cambi
         If Check2.CheckState = CheckState.Checked Then
             ' Period label for grouping. Style 112 gives yyyymmdd, so nchar(4) keeps the year. The
             ' month is not zero-padded, so 15 Mar 2023 becomes "2023-3 " (nchar pads with a
-            ' space). The ORDER BY sorts it as text, so "2023-10" comes before "2023-3 ".
+            ' space). As text "2023-10" would come before "2023-3 ", so the ORDER BY uses the
+            ' month as yyyymm.
             sql += vbCrLf & " , CONVERT(nchar(4), DataFattura  , 112)+'-'+CONVERT(nchar(2), Month(DataFattura)  , 112)"
         Else
             sql += vbCrLf & " , CONVERT(nchar(4), DataReport  , 112)+'-'+CONVERT(nchar(2), Month(DataReport)  , 112)"
@@ -214,8 +220,8 @@ Partial Friend Class Avvio_Cambi
         ' Transactions already in the project's report currency need no conversion, so they are
         ' never reported as missing.
         sql += vbCrLf & " AND NOT P.IdValuta = PR.IdValutaReport"
-        ' The GROUP BY and ORDER BY repeat the SELECT period expression under the same Check2
-        ' test. All three branches must use the same date column, or the query fails.
+        ' The GROUP BY repeats the SELECT period expression, and the ORDER BY takes its month,
+        ' under the same Check2 test. All three must use the same date column, or the query fails.
         sql += vbCrLf & " GROUP BY "
         sql += vbCrLf & " Pr.TitoloBreve"
         If Check2.CheckState = CheckState.Checked Then
@@ -231,9 +237,9 @@ Partial Friend Class Avvio_Cambi
         sql += vbCrLf & " Pr.TitoloBreve"
         sql += vbCrLf & " , v.Descrizione "
         If Check2.CheckState = CheckState.Checked Then
-            sql += vbCrLf & " , CONVERT(nchar(4), DataFattura  , 112)+'-'+CONVERT(nchar(2), Month(DataFattura)  , 112)"
+            sql += vbCrLf & " , CONVERT(nchar(6), MIN(DataFattura), 112)"
         Else
-            sql += vbCrLf & " , CONVERT(nchar(4), DataReport  , 112)+'-'+CONVERT(nchar(2), Month(DataReport)  , 112)"
+            sql += vbCrLf & " , CONVERT(nchar(6), MIN(DataReport), 112)"
         End If
 
 
@@ -362,7 +368,7 @@ L0:
             sql += vbCrLf & " , V.Descrizione"
             sql += vbCrLf & " , IdValuta"
             sql += vbCrLf & " ORDER BY "
-            sql += vbCrLf & "  CONVERT(nchar(4), DataFattura  , 112)+'-'+CONVERT(nchar(2), Month(DataFattura)  , 112)"
+            sql += vbCrLf & "  CONVERT(nchar(6), MIN(DataFattura), 112)"
             sql += vbCrLf & " , V.Descrizione"
         End If
 
@@ -480,6 +486,7 @@ L0:
 
             ' The cambiFissi form needs both the project and the report currency of the current
             ' row. If either is empty, no form is opened.
+            If DataGridCambi.CurrentRow Is Nothing Then Exit Sub
             Id_Progetto = DataGridCambi.Rows(DataGridCambi.CurrentRow.Index).Cells("IDProgetto").Value
             Id_Valuta = DataGridCambi.Rows(DataGridCambi.CurrentRow.Index).Cells("IDValutaReport").Value
             If IsNt(Id_Progetto) Then Exit Sub

@@ -55,7 +55,7 @@ Partial Friend Class BustePagaHQCorr
             End If
         End If
 
-        Dim C_quantita As String
+        Dim C_quantita As Object
 
         If C_ind = "Quantita" Then
 
@@ -69,6 +69,7 @@ Partial Friend Class BustePagaHQCorr
             End If
             ' An empty quantity is stored as 1, not left empty.
             If IsNothing.IsNt(C_quantita) = True Then
+                DGBustaPaga.Rows(PosDgv1).Cells(C_ind).Value = 1
                 sql = " Update TempLggBusta" & ApriDbSede.NomePc & " SET " & C_ind & " = 1"
                 sql = sql & vbCrLf & " where  idTransazione=" & DGBustaPaga.Rows(PosDgv1).Cells("idTransazione").Value
                 cn.Execute(sql)
@@ -100,8 +101,9 @@ Partial Friend Class BustePagaHQCorr
         End If
         Dim C_rif As String = ""
         C_rif = DGBustaPaga.Rows(PosDgv1).Cells(C_ind).Value
-        ' Numeric text is passed through Decimal before saving, so "007" is stored as "7".
-        If IsNumeric(C_rif) Then
+        ' Numeric text is passed through Decimal before saving, except for Description, Ref_Nr and
+        ' NrPr, so a reference typed as "007" is saved as typed.
+        If IsNumeric(C_rif) And Not (C_ind = "Description" Or C_ind = "Ref_Nr" Or C_ind = "NrPr") Then
             Dim lValore As Decimal
             lValore = C_rif
             C_rif = lValore
@@ -157,8 +159,8 @@ Partial Friend Class BustePagaHQCorr
             End With
 
         End If
-        ' From here on, errors are ignored, so a failed open or update on the text columns still
-        ' goes on to recalculation.
+        ' From here on, errors let execution go on, and a failed open or update on the text
+        ' columns is checked before recalculation.
         On Error Resume Next
         If C_ind Like "Description" Then
             Dim C_Dscr As String
@@ -226,6 +228,13 @@ Partial Friend Class BustePagaHQCorr
 
             End With
 
+        End If
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Err.Clear()
+            DGBustaPaga.Rows(PosDgv1).Cells(C_ind).Value = SalvaValore
+            SalvaValore = ""
+            Exit Sub
         End If
         ' Quantita has no block after its own save, so it reaches this point too. The balance is
         ' computed after the lines are refreshed.
