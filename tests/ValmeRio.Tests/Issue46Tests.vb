@@ -23,7 +23,7 @@ Public Class Issue46Tests
     End Sub
 
     ''' <summary>Runs a job answering Yes to each message box it shows.</summary>
-    Private Shared Sub Si(lavoro As Action)
+    Friend Shared Sub Si(lavoro As Action)
         Dim t As New Timer With {.Interval = 200}
         AddHandler t.Tick, Sub()
                                For Each m As Form In Application.OpenForms.Cast(Of Form).ToList()

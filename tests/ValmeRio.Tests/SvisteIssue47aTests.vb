@@ -65,6 +65,14 @@ Public Class SvisteIssue47aTests
         Azienda.Sql(Ditta.Db, "insert into CambiInfoEuro (IsoValuta, Inizio, Fine, Tasso) values (@p0, @p1, @p2, 140)", "KES", New Date(2024, 1, 1), New Date(2024, 12, 31))
         Azienda.Sql(Ditta.Db, "insert into bustetesta (IdBusta, IDContatto, Debito_Credito, DataBusta, DataReport, IdValuta, NumeroTransazione, NettoInBusta, AltreTrattenute) values (901, 4003, 'Debito', @p0, @p0, 1002, 901, 14000, 0)", New Date(2024, 3, 15))
         Azienda.Sql(Ditta.Db, "insert into bustedettaglio (IdBusta, IdProgetto, IDConto, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi, Description) values (901, 10000002, 100, 28000, 0, 200, 0, @p0)", "Stipendio")
+        StampaCostiPerProgetto2024()
+        Dim r = Azienda.Sql(Ditta.Db, "select Tasso, NettoInBusta, CostoValProgetto, CostoEuroProgetto from tmpStampaBusteProgetti where IdValuta = 1002").Rows(0)
+        Assert.Equal("140 100 28000 200", String.Join(" ", r.ItemArray.Select(Function(v) CDec(v).ToString("0"))))
+    End Sub
+
+    ''' <summary>The print menu (Avvio_1 Command5), Command40 (staff cost by project), with the
+    ''' year 2024 typed in the InputBox that it shows.</summary>
+    Friend Shared Sub StampaCostiPerProgetto2024()
         Azienda.Campo("AbilitazioneUtente", "AB_Personale") = True
         Clic(Apri("Avvio_1"), "Command5")
         ' The year asked by the InputBox, typed and confirmed.
@@ -81,8 +89,6 @@ Public Class SvisteIssue47aTests
         Finally
             anno.Dispose()
         End Try
-        Dim r = Azienda.Sql(Ditta.Db, "select Tasso, NettoInBusta, CostoValProgetto, CostoEuroProgetto from tmpStampaBusteProgetti where IdValuta = 1002").Rows(0)
-        Assert.Equal("140 100 28000 200", String.Join(" ", r.ItemArray.Select(Function(v) CDec(v).ToString("0"))))
     End Sub
 
     Private Shared Sub Sceglie(f As Form, combo As String, valore As Object)

@@ -59,19 +59,8 @@ Public Class SvisteIssue70dTests
         Scegli(f, "DataProgetto", 10000002)
         Scegli(f, "DCValute", 1001)
         ' The job asks whether to use the field and whether to export the detail: Yes to both.
-        Dim si As New Timer With {.Interval = 200}
-        AddHandler si.Tick, Sub()
-                                For Each m As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                    If m.GetType().Name = "MessageBoxForm" Then m.DialogResult = DialogResult.Yes : m.Close()
-                                Next
-                            End Sub
-        si.Start()
-        Dim cartella As String
-        Try
-            cartella = Salvando(Sub() Azienda.Evento(Controllo(f, "Button5"), "OnClick", EventArgs.Empty))
-        Finally
-            si.Dispose()
-        End Try
+        Dim cartella As String = Nothing
+        Issue46Tests.Si(Sub() cartella = Salvando(Sub() Azienda.Evento(Controllo(f, "Button5"), "OnClick", EventArgs.Empty)))
         Using libro As New ClosedXML.Excel.XLWorkbook(IO.Directory.GetFiles(cartella, "FinFlows*.xlsx").Single())
             Dim foglio = libro.Worksheet("List")
             Dim totale = foglio.Column(1).CellsUsed().Single(Function(c) c.GetString() = "Roma Total")

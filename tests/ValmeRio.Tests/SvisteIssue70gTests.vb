@@ -24,22 +24,7 @@ Public Class SvisteIssue70gTests
         Azienda.Sql(db, "insert into bustedettaglio (IdBusta, IdProgetto, IDConto, ImportoDepositi, EuroDepositi, EuroPrelievi, Description) values (7001, 10000002, 100, 1000, 1000, 0, @p0)", "Stipendio")
         Azienda.Sql(db, "insert into bustetesta (IdBusta, IDContatto, Debito_Credito, DataBusta, DataReport, IdValuta, NumeroTransazione, NettoInBusta, AltreTrattenute) values (7002, 4003, 'Credito', @p0, @p0, 1001, 7002, 50, 0)", New Date(2024, 3, 20))
         Azienda.Sql(db, "insert into bustedettaglio (IdBusta, IdProgetto, IDConto, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi, Description) values (7002, 10000002, 100, 50, 0, 50, 0, @p0)", "Rimborso")
-        Azienda.Campo("AbilitazioneUtente", "AB_Personale") = True
-        Clic(Apri("Avvio_1"), "Command5")
-        ' The year asked by the InputBox, typed and confirmed.
-        Dim anno As New Timer With {.Interval = 300}
-        AddHandler anno.Tick, Sub()
-                                  For Each d In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso x.AcceptButton IsNot Nothing AndAlso x.GetType().Name <> "MessageBoxForm").ToList()
-                                      d.Controls.OfType(Of TextBox)().Single().Text = "2024"
-                                      d.AcceptButton.PerformClick()
-                                  Next
-                              End Sub
-        anno.Start()
-        Try
-            Clic(Azienda.Maschera("Avvio_stampe"), "Command40")
-        Finally
-            anno.Dispose()
-        End Try
+        SvisteIssue47aTests.StampaCostiPerProgetto2024()
         Dim t = Azienda.Sql(db, "select BusteTesta_IdBusta, OneriProgetto, CostoValProgetto, CostoEuroProgetto from tmpStampaBusteProgetti order by BusteTesta_IdBusta")
         Assert.Equal("7001:300:1000:1000 7002:0:-50:-50", String.Join(" ", t.Rows.Cast(Of DataRow).Select(Function(r) String.Join(":", r.ItemArray.Select(Function(v) If(IsDBNull(v), "null", CDec(v).ToString("0")))))))
     End Sub

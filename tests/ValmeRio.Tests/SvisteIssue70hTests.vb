@@ -14,23 +14,6 @@ Public Class SvisteIssue70hTests
         MyBase.New(ditta)
     End Sub
 
-    ''' <summary>Runs a job answering Yes to each message box it shows.</summary>
-    Private Shared Sub Si(lavoro As Action)
-        Dim t As New Timer With {.Interval = 200}
-        AddHandler t.Tick, Sub()
-                               For Each m As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                   If m.GetType().Name = "MessageBoxForm" Then m.DialogResult = DialogResult.Yes : m.Close()
-                               Next
-                           End Sub
-        t.Start()
-        Try
-            lavoro()
-            Application.DoEvents()
-        Finally
-            t.Dispose()
-        End Try
-    End Sub
-
     ''' <summary>A saved payslip of Mario Verdi, slip 7001 of office 1: his debt line of 300 and
     ''' three charges lines on the salaries account, the third with a deduction; the correction
     ''' form opened on it, as ChiamaCorrezioneContabilit_ opens it.</summary>
@@ -72,7 +55,7 @@ Public Class SvisteIssue70hTests
         Dim g = CType(Controllo(f, "DGBustaPaga"), DataGridView)
         g.CurrentCell = Riga(g, 1, 3).Cells("Description")
         Azienda.ModaliChiuse(Sub() Azienda.Evento(g, "OnDoubleClick", EventArgs.Empty))
-        Si(Sub() CType(Controllo(f, "BPNCommand3"), Button).PerformClick())
+        Issue46Tests.Si(Sub() CType(Controllo(f, "BPNCommand3"), Button).PerformClick())
         Assert.Equal("1:180:30 2:150:0", Righe("IdProg, EuroDepositi, EuroPrelievi"))
     End Sub
 
