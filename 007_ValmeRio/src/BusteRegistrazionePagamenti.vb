@@ -133,7 +133,7 @@ DimErr:
 
 
             sql = "Select * from tmpStampaBuste" & NomePc & " where Debito_Credito =  'Credito'"
-            sql &= vbCrLf & " AND  tmpStampaBuste" & NomePc & ".IdBusta = " & C_busta
+            sql &= vbCrLf & " AND  tmpStampaBuste" & NomePc & ".IdBusta = " & C_busta & " AND ImportoLordo > 0"
 
             On Error Resume Next
             rrcd10.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
@@ -420,13 +420,15 @@ DimErr:
         Dim Bs As BindingSource
 
         With rrcd1
-            ' Totals only ticked rows. When none is ticked the SUM is NULL and the box keeps its
-            ' previous text.
+            ' Totals only ticked rows. When none is ticked the SUM is NULL and the box shows
+            ' zero.
             .Open(" SELECT sum(SaldoBusta) as Totale FROM tmpStampaBuste" & NomePc & "   where not pagamentosino =0", cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockOptimistic)
 
             If .EOF = False Then
                 If IsNt(.Fields("Totale").value) = False Then
                     TotalePagamento.Text = FormatNumber(.Fields("Totale").value, 2)
+                Else
+                    TotalePagamento.Text = FormatNumber(0, 2)
                 End If
 
 
@@ -947,7 +949,7 @@ DimErr:
         sql = sql & vbCrLf & " tmpStampaBuste" & NomePc & ".SaldoBustaEuro, "
         sql = sql & vbCrLf & " cast((tmpStampaBuste" & NomePc & ".PagamentoSiNo) as Bit) as PagamentoSiNo, "
 
-        If StringaCol = "SaldoBustaEuro" Then
+        If StringaCol = "SaldoBusta" Then
             DataGrid1.BeginEdit(True)
         ElseIf StringaCol = "PagamentoSiNo" Then
             Dim Valore As Integer
