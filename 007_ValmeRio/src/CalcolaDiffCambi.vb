@@ -221,11 +221,11 @@ L1:
 		cn.Execute(sql)
 		' This must run after the insert, because it updates the rows just created.
 		Call AggiornaValori()
-		' Without a project there is no WHERE clause, so every row in the table is reset, not only
-		' those in the range.
+		' Only rows in the range, and of the project when one is chosen, are reset.
 		sql = "UPDATE  Partitadoppiadiffcambi Set EuroDepositiInforEuro=0, EuroPrelieviInforEuro=0, DiffCambioInforEuro =0 "
+		sql = sql & vbCrLf & " where datatransazione between " & StringaData(DataInizio.Text) & " and " & StringaData(DataFine.Text)
 		If IsNothing.IsNt(Id_Progetto) = False Then
-			sql = sql & vbCrLf & " where idprogettorendiconto = " & Id_Progetto
+			sql = sql & vbCrLf & " and idprogettorendiconto = " & Id_Progetto
 		End If
 		EseguiSqlComm(sql)
 		' Option1 and Option4 are kept mutually exclusive, so only one rate routine runs.
@@ -279,11 +279,12 @@ L1:
 L2:
 		MsgBox(Err.Number & " " & Err.Description)
 		Err.Clear()
-		Resume L1
+		Exit Sub
 
 L3:
+		MsgBox(Err.Number & " " & Err.Description)
 		Err.Clear()
-		Resume L0
+		Exit Sub
 
 L4:
 		MsgBox(Err.Description)
@@ -402,19 +403,19 @@ L3:
 L4:
 		MsgBox(Err.Number & " " & Err.Description)
 		Err.Clear()
-		Resume L0
+		Exit Sub
 L5:
 		MsgBox(Err.Number & " " & Err.Description)
 		Err.Clear()
-		Resume L1
+		Exit Sub
 L6:
 		MsgBox(Err.Number & " " & Err.Description)
 		Err.Clear()
-		Resume L2
+		Exit Sub
 L7:
 		MsgBox(Err.Number & " " & Err.Description)
 		Err.Clear()
-		Resume L3
+		Exit Sub
 	End Sub
 	''' <summary>
 	''' Lists the currencies in the summary table that have no InforEuro rate on the end date. The
