@@ -109,16 +109,16 @@ Partial Module CalcolaScadenze
                     rs1.Close()
 
                 End If
+                On Error GoTo errSostituisciPor
                 .Update()
                 .Close()
             End With
         Loop
-        rs.Close()
+        If rs.State <> ADODB.ObjectStateEnum.adStateClosed Then rs.Close()
         Exit Sub
 errSostituisciPor:
-        ' Any runtime error continues at the next statement, so a failed open or update does not
-        ' stop the sub.
-        Resume Next
+        ' Any runtime error is passed on to the caller.
+        Err.Raise(Err.Number, Err.Source, Err.Description)
     End Sub
     ''' <summary>
     ''' Creates or refreshes the receipt for one instalment. Once the receipt has a submission date,
@@ -128,7 +128,7 @@ errSostituisciPor:
         Dim IDScadenziario As Integer
         Dim ImportoPagamento As Decimal
 
-        If IsNothing.IsNt(rrcdz!ImportoPagamento) Or rrcdz!ImportoPagamento < 0 Then
+        If IsNothing.IsNt(rrcdz!ImportoPagamento) OrElse rrcdz!ImportoPagamento < 0 Then
             Exit Sub
         End If
         On Error GoTo errAggiorna_Portafoglio
@@ -179,7 +179,7 @@ errSostituisciPor:
         rs.Close()
         Exit Sub
 errAggiorna_Portafoglio:
-        Resume Next
+        Err.Raise(Err.Number, Err.Source, Err.Description)
     End Sub
 
 
