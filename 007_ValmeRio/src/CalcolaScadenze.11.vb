@@ -24,8 +24,9 @@ Partial Module CalcolaScadenze
             rrcd7.Open(CmCPa, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
             If rrcd7.EOF Then
-                IDPagamento = 1
                 rrcd7.Close()
+                If IDPagamento = 1 Then GoTo ESCI
+                IDPagamento = 1
             Else
                 Exit While
             End If
@@ -59,13 +60,13 @@ Partial Module CalcolaScadenze
 
         If Not IsNt(rrcd7.Fields("IDDecorrenza").Value) Then
 
-            Giorno = CType(rrcd3.Fields("GiornoScadenza").Value, Double)
+            Giorno = If(IsNt(rrcd3.Fields("GiornoScadenza").Value), 0, CType(rrcd3.Fields("GiornoScadenza").Value, Double))
 
-            Giorno1 = CType(rrcd3.Fields("GiornoScadenza1").Value, Double)
+            Giorno1 = If(IsNt(rrcd3.Fields("GiornoScadenza1").Value), 0, CType(rrcd3.Fields("GiornoScadenza1").Value, Double))
 
-            Giorno2 = CType(rrcd3.Fields("GiornoScadenza2").Value, Double)
+            Giorno2 = If(IsNt(rrcd3.Fields("GiornoScadenza2").Value), 0, CType(rrcd3.Fields("GiornoScadenza2").Value, Double))
 
-            Giorno3 = CType(rrcd3.Fields("GiornoScadenza3").Value, Double)
+            Giorno3 = If(IsNt(rrcd3.Fields("GiornoScadenza3").Value), 0, CType(rrcd3.Fields("GiornoScadenza3").Value, Double))
 
 
             If Not IsNt(rrcd3.Fields("mese1").Value) Then
@@ -199,6 +200,7 @@ Partial Module CalcolaScadenze
                     Case Else
                         Appg = Giorno
                         Appmm = Appmm + 1
+                        If Appmm > 12 Then Appmm = Appmm - 12 : Appaa = Appaa + 1
                         Select Case Appmm
                             Case mese1
                                 Appmm = Appmm + 1
@@ -228,6 +230,7 @@ Partial Module CalcolaScadenze
                     Case Else
                         Appg = Giorno
                         Appmm = Appmm + 1
+                        If Appmm > 12 Then Appmm = Appmm - 12 : Appaa = Appaa + 1
                         Select Case Appmm
                             Case mese1
                                 Appmm = Appmm + 1
@@ -257,6 +260,7 @@ Partial Module CalcolaScadenze
                     Case Else
                         Appg = Giorno
                         Appmm = Appmm + 1
+                        If Appmm > 12 Then Appmm = Appmm - 12 : Appaa = Appaa + 1
                         Select Case Appmm
                             Case mese1
                                 Appmm = Appmm + 1
@@ -283,6 +287,7 @@ Partial Module CalcolaScadenze
                     Case Else
                         Appg = Giorno
                         Appmm = Appmm + 1
+                        If Appmm > 12 Then Appmm = Appmm - 12 : Appaa = Appaa + 1
                         ' Here only the first matching excluded month is skipped, because these
                         ' cases share one Select.
                         Select Case Appmm
