@@ -5,7 +5,8 @@ Partial Module CalcolaScadenze
     ''' </summary>
     Public Sub Calcola_AltreScadenze_Da_File()
 
-        Dim r, I, K, Tout, Counter As Short
+        Dim r, K, Tout, Counter As Short
+        Dim I As Integer
         Dim d, E As Short
         Dim S1, S2, S3, S5 As Short
         Dim w5 As Short
@@ -20,6 +21,7 @@ Partial Module CalcolaScadenze
         Dim sSql6, sSQL5, sSql8, sSQL As String
 
 
+        On Error GoTo Errore
         cn.Open(ApriDbSede.ConnServer & "database=" & ApriDbSede.Nome_Db)
 
 
@@ -330,7 +332,7 @@ Fine1:
                         Tmp = DateSerial(anno, mese + 1, 0)
                 End Select
 
-                On Error Resume Next
+                On Error GoTo Errore
                 If IsNt(Tmp) = True Then
                     Tmp = DateSerial(anno, mese, w5)
                 End If
@@ -383,9 +385,15 @@ Fine1:
 
             Next S5
 
+            rrcd1.Filter = "iddebito = " & rrcd0.Fields("idDebito").Value & " and RataNr > " & r
+            While rrcd1.EOF = False
+                rrcd1.Delete()
+                rrcd1.MoveNext()
+            End While
+
             rrcd2.Requery()
             rrcd3.Requery()
-            rrcd4.Requery()
+            If rrcd4.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd4.Requery()
 
             If Y = 1 Then
             Else
@@ -408,6 +416,18 @@ Press:
         Exit Sub
         Resume Press
         Close_rrcd()
+
+Errore:
+        Dim exErrore As Exception = Err.GetException()
+        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        If rrcd0.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd0.Close()
+        If rrcd2.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd2.Close()
+        If rrcd3.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd3.Close()
+        If cn.State <> ADODB.ObjectStateEnum.adStateClosed Then cn.Close()
+        Throw exErrore
 
     End Sub
 
