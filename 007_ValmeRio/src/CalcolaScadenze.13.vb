@@ -101,8 +101,8 @@ Partial Module CalcolaScadenze
 
             sql = sql & vbCrLf & "  having "
 
-            ' The HAVING repeats the select's sums without the CASE. When a contact has no payment
-            ' rows, no ledger rows or no schedules, the difference is NULL and the contact is not
+            ' The HAVING repeats the select's sums, with ISNULL only on the paid sum. When a contact
+            ' has no ledger rows or no schedules, the difference is NULL and the contact is not
             ' inserted. Example: ledger 1000, schedules 1200, paid 200 gives 1000 - (1200 - 200) =
             ' 0, so it is not flagged.
             sql = sql & vbCrLf & "  (SELECT     SUM(EUROPRELIEVI-EURODEPOSITI) AS Expr1"
@@ -112,12 +112,12 @@ Partial Module CalcolaScadenze
             sql = sql & vbCrLf & "                ) -"
 
             sql = sql & vbCrLf & "  (SUM(D.ImportoPagamento)-"
-            sql = sql & vbCrLf & "  (SELECT     SUM(ImportoPagato) AS Expr1"
+            sql = sql & vbCrLf & "  ISNULL((SELECT     SUM(ImportoPagato) AS Expr1"
             sql = sql & vbCrLf & "                FROM   fornitoriratepagamenti AS P"
 
             sql = sql & vbCrLf & "                Where (IdFornitore = C.idcontatto) "
 
-            sql = sql & vbCrLf & "                )) <>0"
+            sql = sql & vbCrLf & "                ),0)) <>0"
             cn.Execute(sql)
 
 
@@ -182,9 +182,9 @@ Partial Module CalcolaScadenze
             sql = sql & vbCrLf & "     FROM     partitadoppia AS PD"
             sql = sql & vbCrLf & "     WHERE (IDContatto = C.IdContatto)) "
             sql = sql & vbCrLf & " - (SUM(D.ImportoPagamento) "
-            sql = sql & vbCrLf & " - (SELECT SUM(ImportoPagato) AS Expr1"
+            sql = sql & vbCrLf & " - ISNULL((SELECT SUM(ImportoPagato) AS Expr1"
             sql = sql & vbCrLf & "    FROM     ClientiRateIncassi AS P"
-            sql = sql & vbCrLf & "    WHERE (IdFornitore = C.IdContatto))) <> 0)"
+            sql = sql & vbCrLf & "    WHERE (IdFornitore = C.IdContatto)),0)) <> 0)"
             cn.Execute(sql)
 
 
@@ -201,7 +201,7 @@ Partial Module CalcolaScadenze
         ' The work table is filled before this point, so the cursor reads a fixed list while the
         ' loop deletes and reloads other tables.
         Rs.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-        While Not Rs.EOF
+        While Rs.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not Rs.EOF
 
             Id_Fornitore = Rs.Fields("idFornitore").Value
             ' All seven tables are cleared for the contact, whatever its type, so nothing from the
