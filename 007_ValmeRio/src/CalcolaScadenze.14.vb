@@ -251,7 +251,7 @@ Partial Module CalcolaScadenze
 
         sql = "Delete From FornitoriPagamenti"
         sql = sql & vbCrLf & "            Where Not Exists(Select IdDebito from"
-        sql = sql & vbCrLf & "            FornitoriDebiti  where IdDebito =FornitoriDebiti.IdDebito )"
+        sql = sql & vbCrLf & "            FornitoriDebiti  where IdDebito =FornitoriPagamenti.IdDebito )"
         cn.Execute(sql)
 
         sql = "Delete From FornitoriRatePagamenti"
@@ -380,6 +380,8 @@ Partial Module CalcolaScadenze
         Dim IPGt As Double
         Dim IPGtval As Double
         Dim DataScad As Date
+        Dim C_Valuta As Object
+        Dim TassoCambio As Object
 
         ' Splits every payment row with NrRate > 1 in place. The existing row becomes instalment
         ' 1, and rows 2..NrRate are added for the same debt. Instalments 1..n-1 each get the total
@@ -417,6 +419,8 @@ Partial Module CalcolaScadenze
                 Bloccata = !Bloccata
                 Riba = !Riba
                 Presentata = !Presentata
+                C_Valuta = !IdValuta.Value
+                TassoCambio = !TassoC.Value
                 ' NrRate is at least 2 here because of the NrRate > 1 filter, so this division
                 ' never divides by zero. ImportoPagamento and ImportoPagamentoVal are rounded
                 ' separately, and each keeps its own running total.
@@ -464,9 +468,9 @@ Partial Module CalcolaScadenze
                     !IdData = DataFat
                     !DataPagamento = DataScad
                     !ImportoPagamento = ipgval
-                    !IdValuta = ipgval
+                    !IdValuta = C_Valuta
                     !ImportoPagamentoVal = IPGNval
-                    !TassoC = ipgval
+                    !TassoC = TassoCambio
                     !ImportoPagato = ipgval
                     !ImportoPagatoVal = IPGNval
 
