@@ -9,9 +9,11 @@ Partial Module CalcolaScadenze
     ''' is left of the payment is split in two.
     ''' </summary>
     Private Sub AggiornaRateDebiti(ByVal C_temp As Double)
-        ' Any runtime error jumps to errore, which resumes at the statement after the one that
-        ' failed. A failed Open, Update or AddNew is therefore skipped, and processing carries on.
+        ' Any runtime error jumps to errore, which sets errato and resumes at the statement after
+        ' the one that failed. A failed Open, Update or AddNew is checked through errato, so the
+        ' payment is not linked to an instalment that was not updated.
         On Error GoTo errore
+        Dim errato As Boolean
         sql = "UPDATE FornitoriRatePagamenti set  ImportoPagatoVal=ImportoPagato where idValuta = 1001   "
         cn.Execute(sql)
         sql = "SELECT     "
@@ -31,7 +33,9 @@ Partial Module CalcolaScadenze
         ' Payments are applied in date order, so earlier payments settle the earliest instalments.
         sql = sql & vbNewLine & " ORDER BY IdFornitore, DataPagato"
         With rrcd0
+            errato = False
             .Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+            If errato Then Exit Sub
             Dim ImportoPagato As Decimal
             Dim ImportoPagatoVal As Decimal
             Do While Not .EOF
@@ -50,7 +54,9 @@ Partial Module CalcolaScadenze
                 ' Because it is reopened for every payment, instalments paid off by the previous
                 ' payment drop out.
                 sql = sql & vbNewLine & " ORDER BY IdFornitore, DataPagamento, IdData"
+                errato = False
                 rrcd1.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+                If errato Then .Close() : Exit Sub
                 Dim ImportoPagamento As Decimal
                 Dim ImportoPagamentoVal As Decimal
                 Do While Not rrcd1.EOF
@@ -63,6 +69,7 @@ Partial Module CalcolaScadenze
                     ' Example: a payment of 300 against open rests of 100 and 500. The 100
                     ' instalment is paid in full and 200 is left. The 500 instalment is then cut
                     ' to 200 and marked paid, and a new instalment of 300 is added.
+                    errato = False
                     Select Case ImportoPagamento
                         Case ImportoPagato
                             ImportoPagamento = ImportoPagamento - ImportoPagato
@@ -71,6 +78,7 @@ Partial Module CalcolaScadenze
                             rrcd1.Fields("ImportoPagatoVal").Value = rrcd1.Fields("ImportoPagatoVal").Value + ImportoPagatoVal
                             rrcd1.Fields("DataPagato").Value = .Fields("DataPagato").Value
                             rrcd1.Update()
+                            If errato Then rrcd1.CancelUpdate() : Exit Do
                             On Error GoTo errore
                             .Fields("IdDebito").Value = rrcd1.Fields("IdDebito").Value
                             .Fields("IdRata").Value = rrcd1.Fields("Id").Value
@@ -80,12 +88,13 @@ Partial Module CalcolaScadenze
                         ' The instalment's rest is larger than the payment. The instalment is
                         ' reduced to the paid amount, and its remainder becomes a new row below.
                         Case Is > ImportoPagato
-                            rrcd1.Fields("ImportoPagamento").Value = ImportoPagato
-                            rrcd1.Fields("ImportoPagamentoVal").Value = ImportoPagatoVal
+                            rrcd1.Fields("ImportoPagamento").Value = rrcd1.Fields("ImportoPagato").Value + ImportoPagato
+                            rrcd1.Fields("ImportoPagamentoVal").Value = rrcd1.Fields("ImportoPagatoVal").Value + ImportoPagatoVal
                             rrcd1.Fields("ImportoPagato").Value = rrcd1.Fields("ImportoPagato").Value + ImportoPagato
                             rrcd1.Fields("ImportoPagatoVal").Value = rrcd1.Fields("ImportoPagatoVal").Value + ImportoPagatoVal
                             rrcd1.Fields("DataPagato").Value = .Fields("DataPagato").Value
                             rrcd1.Update()
+                            If errato Then rrcd1.CancelUpdate() : Exit Do
                             On Error GoTo errore
                             If IsNt(.Fields("IdDebito").Value) Then
                                 .Fields("IdDebito").Value = rrcd1.Fields("IdDebito").Value
@@ -128,6 +137,7 @@ Partial Module CalcolaScadenze
                             ' This recordset is used only to get an updatable cursor for AddNew on
                             ' FornitoriPagamenti.
                             sql = "Select  *  FROM  FornitoriPagamenti  WHERE  id=0  "
+                            errato = False
                             rrcd30.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
                             rrcd30.AddNew()
                             rrcd30.Fields("IdDebito").Value = idDebito
@@ -156,6 +166,12 @@ Partial Module CalcolaScadenze
                             rrcd30.Fields("Presentata").Value = Presentata
                             rrcd30.Fields("Seleziona").Value = 0
                             rrcd30.Update()
+                            If errato Then
+                                rrcd30.CancelUpdate()
+                                rrcd1.Fields("ImportoPagamento").Value = rrcd1.Fields("ImportoPagamento").Value + ImportoPagamento1
+                                rrcd1.Fields("ImportoPagamentoVal").Value = rrcd1.Fields("ImportoPagamentoVal").Value + ImportoPagamentoVal1
+                                rrcd1.Update()
+                            End If
                             rrcd30.Close()
                             ImportoPagato = Nothing
                             ImportoPagamento = Nothing
@@ -171,6 +187,7 @@ Partial Module CalcolaScadenze
                             rrcd1.Fields("ImportoPagatoVal").Value = rrcd1.Fields("ImportoPagatoVal").Value + ImportoPagamentoVal
                             rrcd1.Fields("DataPagato").Value = .Fields("DataPagato").Value
                             rrcd1.Update()
+                            If errato Then rrcd1.CancelUpdate() : Exit Do
                             On Error GoTo errore
                             .Fields("IdDebito").Value = rrcd1.Fields("IdDebito").Value
                             .Fields("IdRata").Value = rrcd1.Fields("Id").Value
@@ -190,6 +207,7 @@ Partial Module CalcolaScadenze
         End With
         Exit Sub
 errore:
+        errato = True
         Resume Next
     End Sub
 End Module
