@@ -323,7 +323,7 @@ Partial Module CalcolaScadenze
         Dim Rs As Recordset = rrcd0
         ' Only rows with more than one instalment are expanded. The existing row is rewritten as
         ' instalment 1, and instalments 2..NrRate are added as new rows.
-        sql = "Select * from ClientiIncassi where NrRate > 1"
+        sql = "Select * from ClientiIncassi where NrRate > 1 AND NOT EXISTS (Select IdDebito from ClientiIncassi C2 where C2.IdDebito = ClientiIncassi.IdDebito AND C2.RataNr > 1)"
         If Not IsNt(C_Fornitore) Then
             sql = sql & vbCrLf & " AND IDFornitore =" & C_Fornitore
         End If
@@ -358,6 +358,10 @@ Partial Module CalcolaScadenze
 
 
         Do While Not Rs.EOF
+            If Rs!RataNr > 1 Then
+                Rs.MoveNext()
+                Continue Do
+            End If
             C_Contatto = Rs!idFornitore
             C_data = Rs!IdData
             C_Debito = Rs!idDebito
@@ -382,8 +386,8 @@ Partial Module CalcolaScadenze
             C_Presentata = Rs!Presentata
 
             ' Amounts are rounded to 2 decimals before they are written to the instalment rows.
-            ImportoPagamento = Math.Round(C_ImportoPagamento, 2)
-            ImportoPagamentoVal = Math.Round(C_ImportoPagamentoVal, 2)
+            ImportoPagamento = Math.Round(C_ImportoPagamento / C_Rate, 2)
+            ImportoPagamentoVal = Math.Round(C_ImportoPagamentoVal / C_Rate, 2)
             RestoPagamento = ImportoPagamento
             RestoPagamentoVal = ImportoPagamentoVal
 
@@ -393,11 +397,12 @@ Partial Module CalcolaScadenze
             Rs!DataPagamento = C_Data_Pagamento
             Rs!ImportoPagamento = ImportoPagamento
             Rs!ImportoPagamentoVal = ImportoPagamentoVal
-            Rs!ImportoPagato = ImportoPagamento
-            Rs!ImportoPagatoVal = ImportoPagamentoVal
+            Rs!ImportoPagato = 0
+            Rs!ImportoPagatoVal = 0
             Rs!IdValuta = C_IdValuta
 
             Rs.Update()
+            Dim Segno As Integer = Rs.AbsolutePosition
             For i = 2 To C_Rate
                 ' Instalment 1 keeps the due date set by the insert; later due dates come from
                 ' CalcolaData_scadenza using the base date, the terms and the instalment number.
@@ -422,8 +427,8 @@ Partial Module CalcolaScadenze
                 Rs!DataPagamento = C_Data_Pagamento
                 Rs!ImportoPagamento = ImportoPagamento
                 Rs!ImportoPagamentoVal = ImportoPagamentoVal
-                Rs!ImportoPagato = ImportoPagamento
-                Rs!ImportoPagatoVal = ImportoPagamentoVal
+                Rs!ImportoPagato = 0
+                Rs!ImportoPagatoVal = 0
                 Rs!IdFornitore = C_Contatto
                 Rs!IDPagamento = C_CodicePagamento
                 Rs!IDBanca = C_IDBanca
@@ -440,6 +445,7 @@ Partial Module CalcolaScadenze
                 Rs!IdDebito = C_Debito
                 Rs.Update()
             Next
+            Rs.AbsolutePosition = Segno
 
             Rs.MoveNext()
         Loop
@@ -654,7 +660,7 @@ Partial Module CalcolaScadenze
                         Dim ImportoPagato As Decimal
                         Dim IDBanca As Long
                         Dim IdValuta As Long
-                        Dim Tasso As Long
+                        Dim Tasso As Decimal
 
                         IdTransazione = rsR!IdTransazione
                         IDFornitore = rsR!IdFornitore
@@ -673,7 +679,8 @@ Partial Module CalcolaScadenze
                             Exit Do
                         End If
 
-                        If rrcd1.EOF Then
+                        If rrcd1.AbsolutePosition = rrcd1.RecordCount Then
+                            Dim SegnoIncasso As Integer = rsR.AbsolutePosition
                             rsR.AddNew()
                             rsR!IdDebito = 0
                             rsR!IdRata = 0
@@ -686,6 +693,7 @@ Partial Module CalcolaScadenze
                             rsR!TassoC = Tasso
                             rsR!IDBanca = IDBanca
                             rsR.Update()
+                            rsR.AbsolutePosition = SegnoIncasso
 
                             Exit Do
                         End If
