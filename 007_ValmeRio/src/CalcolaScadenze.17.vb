@@ -104,6 +104,7 @@ Partial Module CalcolaScadenze
 
         With rcTemp
             Do While Not .EOF
+                On Error GoTo L0
                 ' Clears the instalments for this transaction before Registra_Pagamento runs for
                 ' it.
                 cn.Execute("delete from  FornitoriRatePagamenti  where idTransazione = " & CLng(!idtransazione))
