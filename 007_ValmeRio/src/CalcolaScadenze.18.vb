@@ -42,10 +42,10 @@ Partial Module CalcolaScadenze
         'Imposta nr delle rate
         Nr = rrcd7.Fields("NrRate").Value
         NrRate = Nr
-        ' From here NrRate holds the count of instalments already paid, not the NrRate from the
-        ' terms.
+        ' NrRate keeps the NrRate from the terms; RataNrAuxiliar holds the count of instalments
+        ' already paid.
         RataNrAuxiliar = NumeroRateFornitoriPagate(idDebito)
-        Nr = RataNrAuxiliar
+        Nr = NrRate
         NrRate = Nr
         If Nr <= 0 Then
             Nr = 1
@@ -96,8 +96,8 @@ Partial Module CalcolaScadenze
         For m = RataNrAuxiliar + 1 To NrRate
             ' Any error while computing the date leaves the loop and closes rrcd7.
             On Error GoTo finecd
-            ' For example, with 0 paid m = 1 and RataNr 1, while with 2 paid m = 2 and RataNr 3.
-            i = m + RataNrAuxiliar
+            ' For example, with 0 paid m = 1 and RataNr 1, while with 2 paid of 3 m = 3 and RataNr 3.
+            i = m
             ' Values of m outside 1..13 leave x from the previous pass.
             Select Case m
                 Case 1
@@ -142,11 +142,11 @@ Partial Module CalcolaScadenze
             apAux = Year(DataPagamento)
             dpAux = dpAux + giorni
             mpAux = mpAux + y
-            ' A day past 31 rolls into the next month by subtracting 31, e.g. day 20 plus 15 gives
-            ' day 4 of the next month.
+            ' A day past the month's last day rolls into the next month by subtracting the month's
+            ' length, e.g. day 20 plus 15 in a 31-day month gives day 4 of the next month.
             Select Case dpAux
-                Case Is > 31
-                    dpAux = dpAux - 31
+                Case Is > Day(DateSerial(apAux, mpAux + 1, 0))
+                    dpAux = dpAux - Day(DateSerial(apAux, mpAux + 1, 0))
                     mpAux = mpAux + 1
             End Select
             Select Case mpAux
@@ -293,7 +293,7 @@ Partial Module CalcolaScadenze
                     mpAux = mpAux - 12
                     apAux = apAux + 1
             End Select
-            ' DateSerial with day 0 gives the last day of the previous month. Day 29 in February,
+            ' DateSerial with day 0 gives the last day of the previous month. Day 29 or 30 in February,
             ' day 30 in a 31-day month and day 31 in any month therefore all become that month's
             ' last day.
             Select Case dpAux
@@ -307,7 +307,7 @@ Partial Module CalcolaScadenze
                     End If
                 Case 30
                     Select Case mpAux
-                        Case 1, 3, 5, 7, 8, 10, 12
+                        Case 1, 2, 3, 5, 7, 8, 10, 12
                             DataPagamentoAUX = DateSerial(apAux, mpAux + 1, 0)
                         Case Else
                             DataPagamentoAUX = DateSerial(apAux, mpAux, dpAux)
@@ -343,9 +343,9 @@ Partial Module CalcolaScadenze
             rst.Fields("idtransazione").Value = rrcd0.Fields("idtransazione").Value
             rst.Fields("idprogettorendiconto").Value = rrcd0.Fields("idprogettorendiconto").Value
             rst.Fields("IDPagamento").Value = IDPagamento
-            ' The backslash is integer division, so each instalment is a whole-unit quotient, e.g.
-            ' 1000 over 3 gives 333.
-            rst.Fields("ImportoPagamento").Value = Round(ImportoDebito \ NrRate, 2)
+            ' Each instalment is the amount over the count rounded to cents, e.g.
+            ' 1000 over 3 gives 333.33.
+            rst.Fields("ImportoPagamento").Value = Round(ImportoDebito / NrRate, 2)
             ' ImportoRate starts from the amount passed in (taken before ImportoDebito is
             ' reloaded) and loses each written instalment.
             ImportoRate = ImportoRate - rst.Fields("ImportoPagamento").Value
