@@ -142,7 +142,7 @@ Partial Module CalcolaScadenze
 	
 	''' <summary>
 	''' Selects customer postings: contact id above 0, IdMastro 3, and the contact present in
-	''' CercaStatoBadge. Unlike the supplier query, this does not exclude ScadenziarioChiuso.
+	''' CercaStatoBadge. Like the supplier query, this excludes ScadenziarioChiuso.
 	''' </summary>
 	Private Sub ApriClienti(ByRef iii As Double, ByRef C_Sede As Double)
 		sql = " SELECT     "
@@ -152,6 +152,8 @@ Partial Module CalcolaScadenze
 		sql = sql & vbCrLf & " (partitadoppia.idContatto > 0)"
 		sql = sql & vbCrLf & " and partitadoppia.NumeroTransazione = " & iii
 		sql = sql & vbCrLf & " and partitadoppia.idsede = " & C_Sede
+		sql = sql & vbCrLf & " and not exists (select numerotransazione from ScadenziarioChiuso"
+		sql = sql & vbCrLf & " where numerotransazione = Partitadoppia.numerotransazione and idsede = partitadoppia.idsede and idcontatto= partitadoppia.idcontatto)"
 		'Soli clienti crediti o tabella di destinazione clienticrediti
 		sql = sql & vbCrLf & " AND Exists ( SELECT  C.IdContatto FROM    contatti C "
 		sql = sql & vbCrLf & "                    INNER JOIN tipoanagrafica T ON C.IdTipoAnagrafica = T.IdTipoAnagrafica "
@@ -253,7 +255,7 @@ Partial Module CalcolaScadenze
 		ApriClienti(iii, C_Sede)
 		
 		With rcTemp
-			Do While Not .EOF
+			Do While .State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not .EOF
 				
 				' This runs for every posting, before the sign is known, so both branches start
 				' from an instalment table with no rows for this transaction.
@@ -309,7 +311,7 @@ Partial Module CalcolaScadenze
 		ApriFornitori(iii, C_Sede)
 		
 		With rcTemp
-			Do While Not .EOF
+			Do While .State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not .EOF
 				
 				
 				cn.Execute("delete from  FornitoriRatePagamenti  where idTransazione = " & .Fields("idtransazione").Value)
