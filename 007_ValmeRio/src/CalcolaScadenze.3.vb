@@ -96,6 +96,8 @@ es:
         Dim Ricavo, IncremtnoQuantita As Double
 
 
+        On Error GoTo err_frmVisualizzaScadenze
+
         cn = New ADODB.Connection
 
         ' apro la connessione al database
@@ -246,6 +248,8 @@ Prosegui5:
                         ' the months and numeromesi the days. Example: 75 days gives 2 and 15.
                         numeroanni = 12 * NumeroGiorni \ 360
 
+                    Else
+                        numeroanni = 0
                     End If
 
                     numeromesi = NumeroGiorni - numeroanni * 30
@@ -458,7 +462,7 @@ Maiuscole5:
                         ddd = DateSerial(AnnoScadenza, Mese, Anno)
                     End If
 
-                    rrcd1.Filter = "iddebito =  " & rrcd0.Fields("IdAutonumber").Value
+                    rrcd1.Filter = "iddebito =  " & rrcd0.Fields("IdAutonumber").Value & " AND RataNr = " & j & " AND DataPagamento = #" & Format(ddd, "yyyy-MM-dd") & "#"
 
                     If rrcd1.EOF Then
                         rrcd1.AddNew()
@@ -477,7 +481,7 @@ Maiuscole5:
                     rrcd1.Fields("idconto").Value = rrcd0.Fields("idconto").Value
                     rrcd1.Fields("IDPagamento").Value = IDPagamento
 
-                    rrcd1.Fields("NrRate").Value = Dimensione
+                    rrcd1.Fields("NrRate").Value = NumeroScadenze
                     rrcd1.Fields("RataNr").Value = j
                     rrcd1.Fields("IdBanca").Value = 0
 
@@ -540,6 +544,7 @@ Avanti4:
 
         Loop
 Esci5:
+        On Error Resume Next
         rrcd3.Requery()
         rrcd1.Close()
 
