@@ -74,7 +74,7 @@ Partial Module CalcolaScadenze
         sql = sql & vbCrLf & " partitadoppia.ImportoPrelievi,"
         sql = sql & vbCrLf & " partitadoppia.EuroDepositi,"
         sql = sql & vbCrLf & " partitadoppia.EuroPrelievi,"
-        sql = sql & vbCrLf & " partitadoppia.numerotransazione "
+        sql = sql & vbCrLf & " partitadoppia.numerotransazione, 0 as saldo "
         sql = sql & vbCrLf & " "
         sql = sql & vbCrLf & " From partitadoppia inner join contatti on contatti.idcontatto = partitadoppia.idcontatto"
         sql = sql & vbCrLf & " where "
