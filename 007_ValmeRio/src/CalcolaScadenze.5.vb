@@ -18,6 +18,7 @@ Partial Module CalcolaScadenze
         VarConnectionString = ApriDbSede.ConnServer & "database=" & ApriDbSede.Nome_Db
 
 
+        On Error GoTo Errore
         cnImm.Open(VarConnectionString)
         Sql1 = "ProgettiDettaglioImmobilizzi"
 
@@ -100,8 +101,7 @@ Partial Module CalcolaScadenze
             If Rate <= 0 Then Rate = 1
 
 
-            ' When the condition has no IDDecorrenza, Giorno, W1..w3 and MM1..MM3 are not reset.
-            ' They keep the values from the previous budget row, or zero on the first row.
+            ' When the condition has no IDDecorrenza, Giorno, W1..w3 and MM1..MM3 are set to zero.
             If Not IsNt(rrcd2.Fields("IDDecorrenza").Value) Then
 
 
@@ -131,6 +131,14 @@ Partial Module CalcolaScadenze
                 Else
                     MM3 = 0
                 End If
+            Else
+                Giorno = 0
+                W1 = 0
+                W2 = 0
+                w3 = 0
+                MM1 = 0
+                MM2 = 0
+                MM3 = 0
             End If
 
 
@@ -178,7 +186,7 @@ Partial Module CalcolaScadenze
                 ' Deb is a day count converted to whole 30-day months plus leftover days, because
                 ' 12 * Deb \ 360 equals Deb \ 30. For example, 75 days gives Mesi = 2 and Mes =
                 ' 15.
-                If Not Deb = 0 Then Mesi = (12 * Deb \ 360)
+                If Not Deb = 0 Then Mesi = (12 * Deb \ 360) Else Mesi = 0
                 Mes = Deb - (Mesi * 30)
 
                 gg = Day(gIniz)
@@ -390,9 +398,9 @@ Partial Module CalcolaScadenze
                 If IsNt(DataPag) Then DataPag = DateSerial(anno, mm, gg)
 
 
-                ' A payment row is added only when this debt has none yet. Otherwise the first
-                ' existing row for the debt is overwritten in place.
-                rrcd1.Filter = "IdDebito =  " & rrcd0.Fields("IdAutonumber").Value
+                ' A payment row is added only when this debt has none yet for this instalment.
+                ' Otherwise the existing row for that instalment is overwritten in place.
+                rrcd1.Filter = "IdDebito =  " & rrcd0.Fields("IdAutonumber").Value & " AND RataNr = " & i
                 If rrcd1.EOF Then
                     rrcd1.AddNew()
                 Else
@@ -453,6 +461,7 @@ Partial Module CalcolaScadenze
         Loop
 
 Fine:
+        On Error Resume Next
         rrcd3.Requery()
 
         rrcd1.Close()
