@@ -59,7 +59,7 @@ Partial Module CalcolaScadenze
   Public Function Id_TipoInsoluta() As Integer
     Dim r_rimessa_insoluta As ADODB.Recordset
     Id_TipoInsoluta = 0
-    sqlS = " select idtiporimessa from CondizioniPagamentoTipoIncasso where  Descrizione= 'Insolute'"
+    sqlS = " select idtiporimessa, descrizione from CondizioniPagamentoTipoIncasso where  Descrizione= 'Insolute'"
 
     r_rimessa_insoluta = New ADODB.Recordset
     r_rimessa_insoluta.Open(sqlS, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
