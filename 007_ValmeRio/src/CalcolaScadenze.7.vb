@@ -168,10 +168,13 @@ sakta:
         On Error Resume Next
         While rrcd1.EOF = False
             With rrcd1
+                Err.Clear()
                 ImportoDaTogliere = .Fields("ImportoPagamento").Value - .Fields("ImportoPagato").Value
+                If Err.Number <> 0 Then GoTo gotonext
                 ' The existing row now holds only what was actually paid.
                 .Fields("ImportoPagamento").Value = .Fields("ImportoPagato").Value
                 .Update()
+                If Err.Number <> 0 Then .CancelUpdate() : GoTo gotonext
                 If ImportoDaTogliere = 0 Then GoTo gotonext
 
                 sqlS = "select "
@@ -207,6 +210,11 @@ sakta:
                 End If
 
                 rcdx.Update()
+                If Err.Number <> 0 Then
+                    rcdx.CancelUpdate()
+                    .Fields("ImportoPagamento").Value = .Fields("ImportoPagato").Value + ImportoDaTogliere
+                    .Update()
+                End If
                 rcdx.Close()
             End With
 
@@ -227,6 +235,7 @@ gotonext:
         Dim scadenze As Double, ScadenzeVal As Double
         On Error GoTo errore
         ProgressivoPagato = 0
+        ProgressivoPagatoVal = 0
         ImportoRata = 0
         On Error GoTo msgerror
         Dim rcAu As New ADODB.Recordset
@@ -260,6 +269,9 @@ msgerror:
                 If IsNt(.Fields("Pagamenti").Value) = False Then
                     scadenze = .Fields("Scadenze").Value - .Fields("Pagamenti").Value
                 End If
+                ScadenzeVal = 0
+                If IsNt(.Fields("ScadenzeVal").Value) = False Then ScadenzeVal = .Fields("ScadenzeVal").Value
+                If IsNt(.Fields("PagamentiVal").Value) = False Then ScadenzeVal = ScadenzeVal - .Fields("PagamentiVal").Value
                 If IsNt(scadenze) = True Then GoTo salta
                 ' An instalment that is already overpaid has nothing open and gets no payment row.
                 If scadenze < 0 Then GoTo salta
@@ -331,6 +343,11 @@ salta:
 
 ' Any error ends the sub without a message and nothing is returned to the caller.
 errore:
+        If rrcd7.State <> 0 Then
+            If rrcd7.EditMode <> 0 Then rrcd7.CancelUpdate()
+            rrcd7.Close()
+        End If
+        If rcAu IsNot Nothing AndAlso rcAu.State <> 0 Then rcAu.Close()
         Exit Sub
     End Sub
 
