@@ -69,8 +69,7 @@ Partial Module CalcolaScadenze
         NrRate = NrRate - cc
         If NrRate <= 0 Then NrRate = 1
 
-        ' Without IDDecorrenza, the fixed days and skipped months are not reloaded. They keep the
-        ' values left in the module fields by the previous call.
+        ' Without IDDecorrenza, the fixed days and skipped months are set to 0.
         If Not IsNt(rrcd7.Fields("IDDecorrenza").Value) Then
             rrcd3.Filter = "iddecorrenza = " & rrcd7.Fields("IDDecorrenza").Value
             rrcd3.MoveFirst()
@@ -99,6 +98,14 @@ Partial Module CalcolaScadenze
                 mese3 = 0
             End If
 
+        Else
+            Giorno = 0
+            Giorno1 = 0
+            Giorno2 = 0
+            Giorno3 = 0
+            mese1 = 0
+            mese2 = 0
+            mese3 = 0
         End If
 
         Dim DataEmissione1 As Date
@@ -368,6 +375,8 @@ zz1:
                     Select Case Mese_Scadenza
                         Case 1
                             DataScad = DateSerial(AnnoScadenza, CShort(Mese_Scadenza + 1), 0)
+                        Case 2
+                            DataScad = DateSerial(AnnoScadenza, CShort(Mese_Scadenza + 1), 0)
                         Case 3
                             DataScad = DateSerial(AnnoScadenza, CShort(Mese_Scadenza + 1), 0)
                         Case 5
@@ -422,18 +431,18 @@ zz1:
 
             rrcd1.Fields("IDPagamento").Value = IDPagamento
 
-            If Riba(Id_Pagamento) Then rrcd1.Fields("Riba").Value = 1
+            If Riba(IDPagamento) Then rrcd1.Fields("Riba").Value = 1
 
             ' Only these register types split by the remaining count and mark receipts. Other
             ' types split by the configured count.
-            If TipoRegIva = "V" Or TipoRegIva = "VR " Or TipoRegIva = "RV" Then
+            If TipoRegIva = "V" Or TipoRegIva = "VR " Or TipoRegIva = "VR" Or TipoRegIva = "RV" Then
 
                 ' Amounts are split on the total rounded to whole units, and the last instalment
                 ' takes the rest. With 1000.40 over 3 and cc 0, the first two get 333.33... each
                 ' and the last 333.73....
                 rrcd1.Fields("ImportoPagamento").Value = CLng(ImportoDebito) / NrRate
                 If i = rataS Then
-                    rrcd1.Fields("ImportoPagamento").Value = ImportoDebito - (((CLng(ImportoDebito) / rataS - cc) * (rataS - cc - 1)))
+                    rrcd1.Fields("ImportoPagamento").Value = ImportoDebito - (((CLng(ImportoDebito) / (rataS - cc)) * (rataS - cc - 1)))
                 End If
                 If LCase(NomeTabella) = "clientiincassi" Then
                     ' Controllo is read right after ControllaRibaDef. When it is False, the bank
@@ -451,7 +460,7 @@ zz1:
 
                 rrcd1.Fields("ImportoPagamento").Value = CLng(ImportoDebito) / rataS
                 If i = rataS Then
-                    rrcd1.Fields("ImportoPagamento").Value = ImportoDebito - ((CLng(ImportoDebito) / rataS - cc) * (rataS - cc - 1))
+                    rrcd1.Fields("ImportoPagamento").Value = ImportoDebito - ((CLng(ImportoDebito) / rataS) * (rataS - cc - 1))
                 End If
 
             End If
