@@ -3,8 +3,8 @@ Imports ADODB
 Partial Module CalcolaScadenze
 
     ''' <summary>
-    ''' The parameters hide the module fields of the same name. IDPagamento, idDebito,
-    ''' ImportoDebito and ImportoDebitoVal may be written back to the caller.
+    ''' The parameters hide the module fields of the same name. IDPagamento and idDebito may be
+    ''' written back to the caller.
     ''' </summary>
     Sub Calcola_scadenza(ByRef idFornitore, ByRef ImportoDebito, ByRef ImportoDebitoVal, ByRef IdValuta, ByRef idDebito, ByRef DataEmissione, ByRef IDPagamento)
         'idFornitore = variabile che contiene l'ID del Fornitore
@@ -29,7 +29,6 @@ Partial Module CalcolaScadenze
         Dim Giorni As Short
         Dim mese As Short
         Dim anno As Short
-        Dim percentualeFattura As Decimal
         Dim ImportoResiduo As Decimal
         Dim ImportoResiduoVal As Decimal
         Dim dataInizio As Date
@@ -39,11 +38,6 @@ Partial Module CalcolaScadenze
         If IsNothing.IsNt(ImportoDebito) Then Exit Sub
         ImportoResiduo = CType(ImportoDebito, Decimal)
         ImportoResiduoVal = CType(ImportoDebitoVal, Decimal)
-        ' This is the ratio of the secondary-currency amount to the euro amount, kept to 4
-        ' decimals and used to rescale the recomputed debt. For example, 1000 and 1200 give
-        ' 1.2, so 600 becomes 720. With a zero amount the division fails, the error is skipped
-        ' and the ratio stays 0.
-        percentualeFattura = Math.Round(ImportoResiduoVal / ImportoResiduo, 4)
         Dim rs6 As ADODB.Recordset = New Recordset()
 
         ' Without a payment id, the supplier's default from Contatti is used and returned to
@@ -74,13 +68,11 @@ Partial Module CalcolaScadenze
         ' vuole pagamento in due o piu rate il numero di rate e lo legge qui
         ' qui deve imputare solo le rate rimanebbti da pagare
         NrRateOriginale = NumeroRateFornitoriPagate(idDebito)
-        ' The installment count returned for the debt replaces the one read from NrRate; f is
-        ' kept at least 1.
-        f = NrRateOriginale
+        ' The installment count read from NrRate is kept; the paid count returned for the
+        ' debt only sets where the loop starts. f is kept at least 1.
+        f = NrRate
         NrRate = f
         If f <= 0 Then f = 1
-        ImportoDebito = ImportiRateFattura(idDebito)
-        ImportoDebitoVal = Math.Round(ImportoDebito * percentualeFattura, 2)
         ' Giorno to Giorno3 and mese1 to mese3 are module-level. When IDDecorrenza is empty
         ' they are not reset and keep the values of the previous call.
         If Not IsNothing.IsNt(rrcd7.Fields("IDDecorrenza").Value) Then
@@ -112,7 +104,7 @@ Partial Module CalcolaScadenze
         ' This drops any time part, so the dates are whole days.
         dataInizio = DateSerial(Year(DataEmissione), Month(DataEmissione), Day(DataEmissione))
         If NrRate = 0 Then NrRate = 1
-        ' This makes the loop run at least once. When both counts are equal, as set above, it
+        ' This makes the loop run at least once. When both counts are equal, it
         ' runs exactly once, for the last installment.
         If NrRateOriginale + 1 > NrRate Then NrRateOriginale = NrRate - 1
         Dim nomeTabella As String
@@ -121,8 +113,8 @@ Partial Module CalcolaScadenze
             ' A failure while computing the date leaves the loop and skips the remaining
             ' installments.
             On Error GoTo L2
-            ' This is the RataNr written. For example, NrRateOriginale 2 with m 3 gives 5.
-            Scadenza = m + NrRateOriginale
+            ' This is the RataNr written. For example, m 3 gives 3.
+            Scadenza = m
             ' Each installment number has its own days column, and 13 uses Oltre12. For m
             ' above 13, Decine keeps the value of the previous pass.
             Select Case m
@@ -436,8 +428,7 @@ Partial Module CalcolaScadenze
             ' installment numbered NrRate also takes what is left of ImportoResiduo, so
             ' rounding cents land on the last one. For example, 100 over 3 gives 33.33 each,
             ' and if all three are written in this call the last becomes 33.34. ImportoResiduo
-            ' starts from the amount passed in, not from the one recomputed by
-            ' ImportiRateFattura.
+            ' starts from the amount passed in, the same one that is split.
             rrcdTempScad.Fields("ImportoPagamento").Value = Math.Round(ImportoDebito / NrRate, 2)
 
             rrcdTempScad.Fields("ImportoPagamentoVal").Value = Math.Round(ImportoDebitoVal / NrRate, 2)
