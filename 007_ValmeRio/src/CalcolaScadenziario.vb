@@ -98,6 +98,7 @@ Module CalcolaScadenziario
             ElemCfm1 = rrcd0.RecordCount
             ElemCfm2 = rrcd1.RecordCount
             If ElemCfm1 = 0 Then
+                rrcd0.Close()
                 GoTo l1
             End If
             rrcd0.MoveFirst()
@@ -547,7 +548,7 @@ l5:
         sql = "SELECT  * FROM ScadenzeMensili ORDER BY Anno, mese"
         rrcd1.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         'domanda qui ora ricalcola disp iniz e finale
-        DispIniziale = 0
+        DispIniziale = fidotot
         DispFinale = DispIniziale
         rrcd1.MoveFirst()
         Do While rrcd1.EOF = False
@@ -682,7 +683,7 @@ l4:
                 rrcd2.MoveNext()
             Loop
             MsgBox(ModuleTraduzioni.S_QInserisciModPag())
-            rrcd2.Fields("IDPagamento").Value = 4
+            rrcd2.Filter = "idpagamento = 4"
 l7:
 
 ' IdTipoRimessa 2 sends the amount to PortafoglioCrediti under testo2. Any other value sends it to
@@ -752,6 +753,8 @@ l8:
             rrcd1.Update()
 
 l5:
+            ' The fallback's filter on condition 4 is dropped, so the next row scans all conditions.
+            rrcd2.Filter = ""
             rrcd2.Requery()
             rrcd0.MoveNext()
         Loop
@@ -848,7 +851,7 @@ l1:
                 rrcd2.MoveNext()
             Loop
             MsgBox(ModuleTraduzioni.S_QInserisciModPag())
-            rrcd2.Fields("IDPagamento").Value = 4
+            rrcd2.Filter = "idpagamento = 4"
 l2:
 
             If rrcd2.Fields("IdTipoRimessa").Value = 2 Then GoTo l15
@@ -858,7 +861,7 @@ l2:
             ' Budget rows are cut off by DataPagamento here, where Calcola_crediti uses iddata.
             rrcd3.MoveFirst()
             Do While rrcd3.EOF = False
-                If rrcd3.Fields("iddata").Value = rrcd0.Fields("iddata").Value Then
+                If rrcd3.Fields("iddata").Value = rrcd0.Fields("DataPagamento").Value Then
                     If rrcd3.Fields("IdTipo").Value = idx Then
                         GoTo l3
                     End If
@@ -886,7 +889,7 @@ l15:
             rrcd1.MoveFirst()
             Do While rrcd1.EOF = False
                 If rrcd1.Fields("iddata").Value = rrcd0.Fields("iddata").Value Then
-                    If rrcd1.Fields("iddata").Value = DataDef Then
+                    If rrcd1.Fields("IdTipo").Value = idx Then
                         GoTo l4
                     End If
                 End If
@@ -902,7 +905,7 @@ l15:
             GoTo l5
 l4:
             rrcd1.Fields("DataPagamento").Value = rrcd1.Fields("iddata").Value
-            rrcd1.Fields("ImportoPagamento").Value = rrcd3.Fields("ImportoPagamento").Value + rrcd0.Fields("ImportoPagamento").Value
+            rrcd1.Fields("ImportoPagamento").Value = rrcd1.Fields("ImportoPagamento").Value + rrcd0.Fields("ImportoPagamento").Value
             rrcd1.Fields("IdBanca").Value = rrcd0.Fields("IdBanca").Value
             rrcd1.Update()
 l5:
