@@ -272,6 +272,11 @@ Private Sub Salvataggio()
     rrcd1.Fields.Item("Fine").Value = Fine.Text
     rrcd1.Fields.Item("Tasso").Value = Tasso.Text
 rrcd1.Update()
+    If Err.Number <> 0 Then
+        Errore = True
+        Risposta = MsgBox(Err.Description, MsgBoxStyle.Critical)
+        rrcd1.CancelUpdate()
+    End If
     Close_rrcd()
     On Error Resume Next
     On Error Resume Next
@@ -376,6 +381,7 @@ End Sub
 Private Sub Visualizza()
 
 
+    If DataGrid1.CurrentRow Is Nothing Then Exit Sub
     ' Holding the row's id in C_cambio makes the next save update this row.
     If IsNt(DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("IdAutonumber").Value) = False Then
         C_cambio = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("IdAutonumber").Value
