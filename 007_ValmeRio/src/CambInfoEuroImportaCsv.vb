@@ -107,6 +107,10 @@ Friend Class CambInfoEuroImportaCsv
 		If IsNt(Fine.Text) Then Exit Sub
 		If IsNt(CTasso.Text) Then Exit Sub
 		If IsNt(CValuta.Text) Then Exit Sub
+		If Not DataGrid1.Columns.Contains(CValuta.Text) Or Not DataGrid1.Columns.Contains(CTasso.Text) Then
+			MsgBox(S_WrongSelectio)
+			Exit Sub
+		End If
 
 		CmdPlay_Click(Me)
 
@@ -204,15 +208,18 @@ Errore:
 		If KeyAscii = 13 Then
 			eventArgs.Handled = True
 			If IsNumeric(CValuta.Text) = True Then
-				' Unlike CTasso, errors here are ignored, so CValuta takes the column name even
-				' when the lookup failed and the preview is left unchanged.
-				On Error Resume Next
+				' As in CTasso, a failed lookup shows a message and CValuta keeps the typed
+				' number.
+				On Error GoTo Errore
 				Dim Nome1 As String
 				Nome1 = "Col" & CValuta.Text
 				Valuta.Text = DataGrid1.Rows(2).Cells(Nome1).Value
 				CValuta.Text = Nome1
 				CTasso.Focus()
 			End If
+			Exit Sub
+Errore:
+			MsgBox(S_WrongSelectio)
 		End If
 	End Sub
 
