@@ -228,12 +228,12 @@ Class CambInfoEuroInterroga
         ' This reselects the row saved by Visualizza; index errors are ignored because of the On
         ' Error Resume Next above.
         If Not IsNt(Absolute_Position) Then
-            DataGridCambi.FirstDisplayedScrollingRowIndex = Absolute_Position - 1
+            DataGridCambi.FirstDisplayedScrollingRowIndex = Absolute_Position
 
             DataGridCambi.Rows(DataGridCambi.FirstDisplayedScrollingRowIndex).Selected = False
             DataGridCambi.Rows(0).Selected = False
 
-            DataGridCambi.Rows(Absolute_Position - 1).Selected = True
+            DataGridCambi.Rows(Absolute_Position).Selected = True
         End If
 
     End Sub
@@ -308,7 +308,7 @@ Class CambInfoEuroInterroga
             Else
                 Importo.Text = FormatNumber(0, 2)
             End If
-            If Not IsNt(Tasso.Text) Then
+            If Not IsNt(Tasso.Text) AndAlso CDbl(Tasso.Text) <> 0 Then
                 ' The rate is read as units of currency per euro, so the amount is divided by it.
                 ' For example, 150 at rate 1.5 gives 100.00. Both texts are converted with the
                 ' current culture.
