@@ -151,7 +151,7 @@ Friend Class CambiApplicaInforEuroSedi
 
 		Do While rrcd20.EOF = False
 			Id_Valuta = CDbl(rrcd20.Fields("IdValuta").Value)
-            TassoCalcolato = CDbl(rrcd20.Fields("Tasso").Value)
+            If IsDBNull(rrcd20.Fields("Tasso").Value) Then TassoCalcolato = 1 Else TassoCalcolato = CDbl(rrcd20.Fields("Tasso").Value)
             ' A rate of 1 makes the euro amounts equal the original amounts.
             If IsNt(TassoCalcolato) Then TassoCalcolato = 1
             ' The rate is held as an integer in millionths. For example, 1.234567 becomes 1234567,
@@ -162,9 +162,13 @@ Friend Class CambiApplicaInforEuroSedi
             sql = " update PartitaDoppia set  "
             sql = sql & vbCrLf & " europrelievi = round(importoprelievi * 1000000/ " & TassoCalcolato & ", 2),"
             sql = sql & vbCrLf & " eurodepositi = round(importodepositi * 1000000/ " & TassoCalcolato & ", 2)"
-            sql = sql & vbCrLf & ", tassocambio = round(" & TassoCalcolato & "/1000000, 4)"
+            sql = sql & vbCrLf & ", tassocambio = round(" & TassoCalcolato & "/1000000.0, 4)"
 			sql = sql & vbCrLf & " where "
-			sql = sql & vbCrLf & " ( idsedecompetenza = " & rrcd20.Fields("idsedecompetenza").Value & ") "
+			If IsNt(Id_Scelta) = True Then
+				sql = sql & vbCrLf & " ( idsedecompetenza = " & rrcd20.Fields("idsedecompetenza").Value & ") "
+			Else
+				sql = sql & vbCrLf & " ( idsede = " & Id_sede & ") "
+			End If
 			sql = sql & vbCrLf & " and ( "
             If Option51.Checked = True Then
                 sql = sql & vbCrLf & " DataReport"
