@@ -68,7 +68,11 @@ Friend Class CambiApplicaInforEuroStati
                 .Close()
             End With
 			C_sede = Sedi(0)
-            If IsNothing.IsNt(C_sede) Then Exit Sub
+            If IsNothing.IsNt(C_sede) Then
+                Cursor = System.Windows.Forms.Cursors.Default
+                ProgressBar1.Visible = False
+                Exit Sub
+            End If
             For Indice = 0 To N_indice
                 C_sede = Sedi(Indice)
                 If Not IsNothing.IsNt(C_sede) Then
