@@ -131,10 +131,12 @@ Friend Class CambiApplicaUicStati
 
     Private Sub DataInizio_Enter(eventSender As Object, eventArgs As EventArgs) Handles Datainizio.Enter
 
-        ' Every entry into the box overwrites whatever was typed with 01/01 of the year after
+        ' Entering an empty box fills it with 01/01 of the year after
         ' LaDataDef(). The + is evaluated before &, so a 2024 date gives "01/01/2025".
-        Stringa = "01/01/" & Year(LaDataDef()) + 1
-        Datainizio.Text = Stringa
+        If IsNt(Datainizio.Text) Then
+            Stringa = "01/01/" & Year(LaDataDef()) + 1
+            Datainizio.Text = Stringa
+        End If
         With Datainizio
             .Select(0, Len(.Text))
         End With
