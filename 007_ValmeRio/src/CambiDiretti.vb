@@ -402,7 +402,8 @@ Friend Class CambiDiretti
     End Sub
 
     ''' <summary>
-    ''' Clears the edit fields and every id. With C_cambio at zero, the next Salvataggio inserts a
+    ''' Clears the edit fields and every id except the project, which stays chosen in the combo.
+    ''' With C_cambio at zero, the next Salvataggio inserts a
     ''' new row.
     ''' </summary>
     Private Sub Azzera()
@@ -412,7 +413,6 @@ Friend Class CambiDiretti
         C_cambio = 0
         C_Sede = 0
         C_Valuta = 0
-        C_Progetto = 0
         Inizio.Text = ""
         Fine.Text = ""
         Tasso.Text = ""
@@ -455,9 +455,9 @@ Friend Class CambiDiretti
             End If
 
         End If
-        ' From here on errors are ignored, so Errore stays False even if a field assignment or
-        ' Update fails.
-        On Error Resume Next
+        ' From here on a failing field assignment or Update sets Errore and shows the message, so
+        ' the fields are kept.
+        On Error GoTo ErroreSalvataggio
         rrcd1("IdValuta").Value = C_Valuta
         rrcd1("Inizio").Value = Inizio.Text
         rrcd1("Fine").Value = Fine.Text
@@ -473,6 +473,14 @@ Friend Class CambiDiretti
         rrcd1.Update()
         Close_rrcd()
         Ridimensiona()
+        Exit Sub
+ErroreSalvataggio:
+        Errore = True
+        Risposta = MsgBox(Err.Description, MsgBoxStyle.Critical)
+        If rrcd1.EditMode <> EditModeEnum.adEditNone Then
+            rrcd1.CancelUpdate()
+        End If
+        Close_rrcd()
     End Sub
 
     ''' <summary>
