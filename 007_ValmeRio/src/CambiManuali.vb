@@ -25,7 +25,9 @@ Module CambiManuali
         ' Rounding to 6 places matches the Numeric(19,6) scale of the rebuilt column. For example,
         ' 1.23456789 is stored as 1.234568.
         sql = "UPDATE PartitaDoppia SET TassoS=Round(TassoCambio, 6)"
+        On Error GoTo TrappolaCopia
         cn.Execute(sql)
+        On Error GoTo Trappola
         ' TassoCambio is copied into TassoS before this drop. Dropping first would lose every
         ' stored rate, because the column is re-added empty and refilled from TassoS.
         sql = "ALTER TABLE PartitaDoppia DROP Column TassoCambio"
@@ -41,11 +43,15 @@ Module CambiManuali
         sql = "ALTER TABLE PartitaDoppiaExtra ADD  TassoCambio Numeric (19,6) NULL"
         cn.Execute(sql)
         Exit Sub
-' A failed statement is logged and execution resumes at the next one. If TassoS already exists,
+' A failed statement is logged and execution resumes at the next one, except a failed copy into
+' TassoS, which is logged and ends the sub before the drop. If TassoS already exists,
 ' the ADD fails but the copy and rebuild still run.
 Trappola:
         Call SalvaInTxtComando(sql)
         Resume Next
+TrappolaCopia:
+        Call SalvaInTxtComando(sql)
+        Exit Sub
     End Sub
     Public Sub CreaNewTabellaCambi()
         On Error Resume Next
@@ -99,10 +105,10 @@ Trappola:
         Resume Next
     End Sub
     Public Sub CreaNewTabellaCambiPC()
-        On Error GoTo Trappola
+        On Error Resume Next
         sql = "DROP TABLE  CambiaDiretto" & NomePc & ""
         cn.Execute(sql)
-        On Error Resume Next
+        On Error GoTo Trappola
         sql = "CREATE TABLE  CambiaDiretto" & NomePc & "("
         sql = sql & vbCrLf & " ID int NOT NULL  IDENTITY(1,1) "
         sql = sql & vbCrLf & " ,IdProgetto int NOT NULL  DEFAULT (0)"
@@ -121,6 +127,7 @@ Trappola:
         sql = sql & vbCrLf & " )"
         cn.Execute(sql)
 
+        On Error Resume Next
         sql = "DROP TABLE  CambiaDirettoReport" & NomePc & ""
         cn.Execute(sql)
         On Error Resume Next
