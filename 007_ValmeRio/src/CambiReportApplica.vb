@@ -154,13 +154,13 @@ Public Class CambiReportApplica
         Cursor = System.Windows.Forms.Cursors.Default
         On Error Resume Next
         sql = ""
-        ' DataFat follows Check2. DataRep 1 means report date, matching Check51 being checked
-        ' below.
+        ' DataFat follows Check2. DataRep 1 means report date and 0 means summary date, matching
+        ' whichever of Check51 and Check50 is checked below.
         DataFat = Check2.CheckState
         DataRep = 1
 
 
-        Check51.CheckState = System.Windows.Forms.CheckState.Checked
+        If Check50.CheckState = System.Windows.Forms.CheckState.Checked Then DataRep = 0 Else Check51.CheckState = System.Windows.Forms.CheckState.Checked
 
         Exit Sub
         MsgBox(Err.Description)
@@ -546,8 +546,8 @@ Public Class CambiReportApplica
         DcQuale.Text = DcQuale.GetItemText(DcQuale.SelectedItem)
 
         If MsgBox(S_AskUpdateDati, MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
-            ' The choice is saved for the shared Id_Progetto, and only when the user answers Yes.
-            SalvaQualeCambioProgetto(Id_Progetto, C_quale)
+            ' The choice is saved for the chosen project, and only when the user answers Yes.
+            SalvaQualeCambioProgetto(C_progetto, C_quale)
         End If
 
 
@@ -730,10 +730,12 @@ Public Class CambiReportApplica
             If F_UsaUic() = True Then Tp = 2
 
             Applica_NewTassiEuro(C_progetto, 0, Tp, CDate(DataInizio.Text), CDate(DataFine.Text), False, False, False)
+            If Err.Number <> 0 Then MsgBox(Err.Description) : Option7.Checked = False : ProgressBar1.Visible = False : Cursor = System.Windows.Forms.Cursors.Default : Exit Sub
 
             If MsgBox(S_ApplicoCambioReport, MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                 Applica_NewTassiReport(C_progetto, CDate(DataInizio.Text), CDate(DataFine.Text), 5, DCValute.Text, C_valuta)
             End If
+            If Err.Number <> 0 Then MsgBox(Err.Description) : Option7.Checked = False : ProgressBar1.Visible = False : ProgressBar2.Visible = False : Cursor = System.Windows.Forms.Cursors.Default : Exit Sub
             Option7.Checked = False
             ProgressBar1.Visible = False
             ProgressBar2.Visible = False
@@ -752,6 +754,10 @@ Public Class CambiReportApplica
 
             If IsNt(C_progetto) = True Then Option8.Checked = False : Exit Sub
             If IsNt(C_valuta) = True Then Option8.Checked = False : Exit Sub
+            If IsNt(DataFine.Text) Or IsDate(DataFine.Text) = False Or
+                IsNt(DataInizio.Text) Or IsDate(DataInizio.Text) = False Then
+                Option8.Checked = False : Exit Sub
+            End If
 
 
             Id_Progetto = C_progetto
@@ -802,6 +808,7 @@ Public Class CambiReportApplica
             Cursor = System.Windows.Forms.Cursors.Default
             On Error Resume Next
             GiraImportiInValutaDiRendicontazione(CDate(DataInizio.Text), CDate(DataFine.Text), CBool(Check2.CheckState), DataRep, C_progetto, (C_valuta))
+            If Err.Number <> 0 Then MsgBox(Err.Description) : ProgressBar1.Visible = False : Exit Sub
 
             If IsNt(C_progetto) = False Then
                 Id_Progetto = C_progetto
@@ -1037,13 +1044,16 @@ Public Class CambiReportApplica
         rrcd0.Open(sql, cn,
                 ADODB.CursorTypeEnum.adOpenKeyset,
                 ADODB.LockTypeEnum.adLockPessimistic)
-        C_quale = rrcd0.Fields("IdWhat").Value
-        rrcd0.Close()
+        Try
+            C_quale = rrcd0.Fields("IdWhat").Value
+        Finally
+            rrcd0.Close()
+        End Try
 
         DcQuale.Text = CaricaValore("CambiWhat", Id_LinguaClient, "id", C_quale)
 
-        ' Setting CheckState from code does not raise Click, so DataRep and DataFat keep their
-        ' previous values here.
+        ' Setting CheckState from code does not raise Click, so DataFat keeps its previous value
+        ' here, and DataRep is set only where the saved report-date choice is read.
         If (C_quale <> 3) And (C_quale <> 7) Then
             Check51.Enabled = False
             Check50.Enabled = False
@@ -1073,11 +1083,11 @@ Public Class CambiReportApplica
             If rrcd0.Fields("UseDReport").Value = 0 Then
                 Check50.CheckState = System.Windows.Forms.CheckState.Checked
                 Check51.CheckState = System.Windows.Forms.CheckState.Unchecked
-
+                DataRep = 0
             Else
                 Check50.CheckState = System.Windows.Forms.CheckState.Unchecked
                 Check51.CheckState = System.Windows.Forms.CheckState.Checked
-
+                DataRep = 1
             End If
             rrcd0.Close()
         End If
@@ -1085,9 +1095,9 @@ Public Class CambiReportApplica
     End Sub
 
 	''' <summary>
-	''' F12 resets the row height, the open-bracket key lists the commands, R unlocks the selected
-	''' row's period and T unlocks the whole date range. Both unlock commands work on
-	''' VariabiliComuni.Id_Progetto.
+	''' F12 resets the row height, the open-bracket key lists the commands, Ctrl+R unlocks the
+	''' selected row's period and Ctrl+T unlocks the whole date range. Both unlock commands work on
+	''' C_progetto, the project shown in the grid.
 	''' </summary>
 	Private Sub DataGridCambi_KeyUp(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles DataGridCambi.KeyUp
 		' rimette a 19 altezza riga
@@ -1107,7 +1117,7 @@ Public Class CambiReportApplica
 			Exit Sub
 		End If
 
-		If eventArgs.KeyCode = System.Windows.Forms.Keys.R Then
+		If eventArgs.KeyCode = System.Windows.Forms.Keys.R And eventArgs.Control Then
 			If Not IsNt(DataGridCambi.Rows(DataGridCambi.CurrentRow.Index).Cells("Periodo").Value) Then
 				Dim Appl As String
 				Dim ValMese As Integer ' mese del cambio di testa al report
@@ -1136,7 +1146,7 @@ Public Class CambiReportApplica
                 If IsNt(ValAnno1) = True Then Exit Sub
 
 				sql = "UPDATE Partitadoppia set ReportLocked =0"
-				sql = sql & vbCrLf & " where IdProgettorendiconto = " & VariabiliComuni.Id_Progetto & ""
+				sql = sql & vbCrLf & " where IdProgettorendiconto = " & C_progetto & ""
 				sql += vbCrLf & " And (Definito = 0 Or Definito Is NULL)"
 				sql += vbCrLf & " And (Correzione=0 Or Correzione Is NULL)"
 				sql += vbCrLf & " And (ReportLocked=1)"
@@ -1160,7 +1170,7 @@ Public Class CambiReportApplica
 
 		' The row's month and year are checked only so that a valid row is required. The update
 		' filters by the date boxes, or by no date at all when either box is empty.
-		If eventArgs.KeyCode = System.Windows.Forms.Keys.T Then  ' sblocca tutt ie partite del progetto
+		If eventArgs.KeyCode = System.Windows.Forms.Keys.T And eventArgs.Control Then  ' sblocca tutt ie partite del progetto
 			If Not IsNt(DataGridCambi.Rows(DataGridCambi.CurrentRow.Index).Cells("Periodo").Value) Then
 				Dim Appl As String
 				Dim ValMese As Integer
@@ -1188,7 +1198,7 @@ Public Class CambiReportApplica
 
 
                 sql = "UPDATE Partitadoppia set ReportLocked =0"
-                sql = sql & vbCrLf & " where IdProgettorendiconto = " & VariabiliComuni.Id_Progetto & ""
+                sql = sql & vbCrLf & " where IdProgettorendiconto = " & C_progetto & ""
                 sql += vbCrLf & " And (Definito = 0 Or Definito Is NULL)"
                 sql += vbCrLf & " And (Correzione=0 Or Correzione Is NULL)"
                 sql += vbCrLf & " And (ReportLocked=1)"
