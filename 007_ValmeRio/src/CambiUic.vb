@@ -61,8 +61,8 @@ Friend Class CambiUic
 		End If
 	End Sub
 	Private Sub Fine_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Fine.Enter
-		' The end date cannot be edited before a start date exists.
-		If IsNt(Inizio.Text) Then
+		' The end date cannot be edited before a valid start date exists.
+		If IsNt(Inizio.Text) Or Not IsDate(Inizio.Text) Then
 			Inizio.Focus()
 			Exit Sub
 		End If
@@ -275,6 +275,13 @@ Friend Class CambiUic
         rrcd1.Fields("Tasso").Value = Tasso.Text
 
         rrcd1.Update()
+        If Err.Number <> 0 Then
+            Errore = True
+            Risposta = MsgBox(Err.Description, MsgBoxStyle.Critical)
+            rrcd1.CancelUpdate()
+            Close_rrcd()
+            Exit Sub
+        End If
 
         Close_rrcd()
         On Error Resume Next
@@ -318,7 +325,7 @@ Friend Class CambiUic
 
 		End If
 
-		If IsNt(DCValute.Text) = False And IsNt(Inizio.Text) = False Then
+		If IsNt(DCValute.Text) = False And IsNt(Inizio.Text) = False And IsDate(Inizio.Text) Then
 			TblInput = "Select "
 			TblInput = TblInput & " * from CambiUic"
 			TblInput = TblInput & " where "
