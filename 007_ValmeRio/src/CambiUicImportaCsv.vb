@@ -41,7 +41,7 @@ Friend Class CambiUicImportaCsv
 
         Dim cntRow As Integer = 1
         On Error GoTo L0
-        Do While objStreamReader.EndOfStream = False
+        Do While tempText IsNot Nothing
             cnt = InStr(1, tempText, vbLf)
             If IsNt(cnt) Then cnt = Len(tempText)
             sql = tempText
@@ -91,7 +91,7 @@ Friend Class CambiUicImportaCsv
         With rrcd1
             .Open("InforEuro" & ApriDbsede.NomePc, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
-            Do While objStreamReader.EndOfStream = False
+            Do While tempText IsNot Nothing
                 .AddNew()
                 ' Fields are cut at the first six commas and Col007 takes the rest of the line. A
                 ' comma inside a quoted value is treated as a separator too.
@@ -538,11 +538,11 @@ L0:
                     sql = sql & vbCrLf & " fine = "
                     sql = sql & vbCrLf & " CONVERT(DATETIME, '"
                     sql = sql & Year(rrcd11.Fields("maxfine").Value)
-                    sql = sql & vbCrLf & "-"
+                    sql = sql & "-"
                     sql = sql & Month(rrcd11.Fields("maxfine").Value)
-                    sql = sql & vbCrLf & "-"
+                    sql = sql & "-"
                     sql = sql & Day(rrcd11.Fields("maxfine").Value)
-                    sql = sql & vbCrLf & "', 102) "
+                    sql = sql & "', 102) "
 
                     cn.Execute(sql)
                 End If
@@ -572,11 +572,11 @@ L0:
                     sql = sql & vbCrLf & " inizio = "
                     sql = sql & vbCrLf & " CONVERT(DATETIME, '"
                     sql = sql & Year(rrcd11.Fields("maxfine").Value)
-                    sql = sql & vbCrLf & "-"
+                    sql = sql & "-"
                     sql = sql & Month(rrcd11.Fields("maxfine").Value)
-                    sql = sql & vbCrLf & "-"
+                    sql = sql & "-"
                     sql = sql & Day(rrcd11.Fields("maxfine").Value)
-                    sql = sql & vbCrLf & "', 102) "
+                    sql = sql & "', 102) "
 
                     cn.Execute(sql)
 
