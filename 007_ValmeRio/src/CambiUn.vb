@@ -82,7 +82,7 @@ Friend Class CambiUn
 
     Private Sub Fine_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Fine.Enter
 
-        If IsNt(Inizio.Text) Then Inizio.Focus() : Exit Sub
+        If IsNt(Inizio.Text) Or Not IsDate(Inizio.Text) Then Inizio.Focus() : Exit Sub
         ' Day 0 of the next month is the last day of the start month. Example: start 15/03 gives
         ' 31/03. For a December start, month 13 rolls into January of the next year, and day 0
         ' gives 31/12.
@@ -308,6 +308,13 @@ Friend Class CambiUn
         rrcd1.Fields("Tasso").Value = Tasso.Text
 
         rrcd1.Update()
+        If Err.Number <> 0 Then
+            Risposta = MsgBox(Err.Description, MsgBoxStyle.Critical)
+            rrcd1.CancelUpdate()
+            Close_rrcd()
+            Errore = True
+            Exit Sub
+        End If
 
         Close_rrcd()
 
@@ -356,6 +363,7 @@ Friend Class CambiUn
             With Inizio : .Select(0, Len(.Text)) : End With
 
             Inizio.Focus()
+            Exit Sub
 
         Else
 
