@@ -283,7 +283,7 @@ AVANT3O:
         Else
             ' Worked example: importo 150 with tasso 1.5 gives ValoreCambio 1500000, and 150 /
             ' 1500000 * 1000000 = 100.00.
-            Cambio = Math.Round(CDec(CSng(importo) / CDec(ValoreCambio) * 1000000), 2)
+            Cambio = Math.Round(CDec(CDec(importo) / CDec(ValoreCambio) * 1000000), 2)
         End If
 
         rrcd30.Close()
@@ -349,7 +349,7 @@ errore:
         If IsNt(ValoreCambio) = True Then
             CambioUIC = 0
         Else
-            CambioUIC = Math.Round(CDec(CSng(importo) / CDec(ValoreCambio) * 1000000), 2)
+            CambioUIC = Math.Round(CDec(CDec(importo) / CDec(ValoreCambio) * 1000000), 2)
         End If
 
         rrcd30.Close()
