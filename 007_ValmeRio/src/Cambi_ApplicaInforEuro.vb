@@ -133,6 +133,8 @@ Inizio:
             sql = " Update " & NomeContabilità & " set  "
             sql = sql & vbCrLf & " TassoCambio = TassoCambio /1000000"
             sql = sql & vbCrLf & " where "
+            sql = sql & vbCrLf & " (ReportLocked =0 or ReportLocked is null) "
+            sql = sql & vbCrLf & " and "
             sql = sql & vbCrLf & " (idprogettorendiconto = " & Id_Progetto
             If S_Unione Then
                 sql = sql & Stringa_Unione
@@ -410,7 +412,7 @@ canc_err:
             ldt_Data_fine = rrcd20.Fields("Fine").Value
             sql = " update PartitaDoppia set  "
             sql = sql & vbCrLf & " eurodepositi = round(importodepositi * 1000000/ " & ldc_tasso & ", 2)"
-            sql = sql & vbCrLf & ", tassocambio = round(" & ldc_tasso & "/1000000, 4)"
+            sql = sql & vbCrLf & ", tassocambio = round(" & ldc_tasso & "/1000000.0, 4)"
 
             sql = sql & vbCrLf & " where "
             sql = sql & vbCrLf & " (Definito =0 or Definito is null) "
@@ -445,7 +447,7 @@ canc_err:
             EseguiSqlComm(sql)
             sql = " update PartitaDoppia set  "
             sql = sql & vbCrLf & " europrelievi = round(importoprelievi * 1000000/ " & ldc_tasso & ", 2)"
-            sql = sql & vbCrLf & ", tassocambio = round(" & ldc_tasso & "/1000000, 4)"
+            sql = sql & vbCrLf & ", tassocambio = round(" & ldc_tasso & "/1000000.0, 4)"
             sql = sql & vbCrLf & " where "
             sql = sql & vbCrLf & " (Definito =0 or Definito is null) "
             sql = sql & vbCrLf & " and "
@@ -580,10 +582,11 @@ canc_err2:
             ' ConvertInCurrencyFromEuro reads NomeContabilità and DataRep. Both must be set before
             ' it is called.
             NomeContabilità = "Partitadoppia"
-            ' DataRep is only ever set to True in this method. With Option50 checked, it keeps
-            ' whatever value it already held.
+            ' DataRep follows the date option: True with Option51 checked, False otherwise.
             If Option51.Checked Then
                 DataRep = True
+            Else
+                DataRep = False
             End If
 
             On Error GoTo canc_err
