@@ -13,6 +13,7 @@ Friend Class Cambi_ApplicaInforEuroFree
         Dim DataFine As Date
         Dim DataEsercizio As Date
         Dim UltimoCambio As Double
+        Dim ErroreConversione As Boolean
         If IsNothing.IsNt(Today) Then Exit Sub
         If Not IsDate(F_DataEsercizio()) Then Exit Sub
         If Not IsDate(Today) Then Exit Sub
@@ -128,6 +129,7 @@ L0:
             sql = sql & vbCrLf & ") "
 
             sql = sql & vbCrLf & " and (idValuta = " & rrcd20.Fields("IdValuta").Value & " )"
+            ErroreConversione = False
             cn.Execute(sql)
 
             ' Must run after the first update. It turns the scaled rate back into units, so
@@ -136,7 +138,7 @@ L0:
 
             sql = sql & vbCrLf & " TassoCambio = TassoCambio /1000000"
             sql = sql & vbCrLf & " where "
-            sql = sql & vbCrLf & "  ( "
+            sql = sql & vbCrLf & " (Correzione=0 and  Definito=0) and ( "
             If Check2.CheckState = CheckState.Checked Then
                 sql = sql & vbCrLf & " datafattura "
             Else
@@ -153,7 +155,7 @@ L0:
             sql = sql & vbCrLf & ") "
 
             sql = sql & vbCrLf & " and (idValuta = " & rrcd20.Fields("IdValuta").Value & " )"
-            cn.Execute(sql)
+            If Not ErroreConversione Then cn.Execute(sql)
 
 
             Passo_attuale = Passo_attuale + Passi
@@ -176,6 +178,7 @@ L2:
         Resume L2
 NomeError:
         MsgBox(Err.Description)
+        ErroreConversione = True
         Resume Next
     End Sub
 
@@ -235,6 +238,8 @@ err_Command1_Click:
         MsgBox(Err.Description)
         Resume Next
 ChiudEventually:
+        Me.Cursor = System.Windows.Forms.Cursors.Default
+        ProgressBar1.Visible = False
     End Sub
 
     Private Sub Command35_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command35.Click
