@@ -221,6 +221,8 @@ errori:
 
         ProgressBar1.Visible = True
 
+        On Error GoTo errori
+
         ' This runs before the loop, which reads ArrDate(1) to ArrDate(11) as period end dates.
         Call CaricaDateReport(Id_Progetto)
 
@@ -260,9 +262,9 @@ errori:
                     sql = sql & vbCrLf & " )"
 
                 Case Else
-                    ' The averaging window starts on the first of ArrDate(i-1)'s month, not on the
-                    ' day after it. With ArrDate(i-1) on 30 June, the window opens on 1 June.
-                    sql = sql & vbCrLf & " where      (CambiInfoEuro.Inizio BETWEEN " & StringaData(DateSerial(Year(ArrDate(i - 1)), Month(ArrDate(i - 1)), 1))
+                    ' The averaging window starts on the day after ArrDate(i-1). With ArrDate(i-1)
+                    ' on 30 June, the window opens on 1 July.
+                    sql = sql & vbCrLf & " where      (CambiInfoEuro.Inizio BETWEEN " & StringaData(DateSerial(Year(ArrDate(i - 1)), Month(ArrDate(i - 1)), Day(ArrDate(i - 1)) + 1))
                     sql = sql & vbCrLf & " AND "
                     If i <> 12 Then
                         sql = sql & StringaData(ArrDate(i))
@@ -299,7 +301,7 @@ errori:
                         sql = sql & vbCrLf & " )"
                     Case Else
 
-                        sql = sql & vbCrLf & " where      (Inizio BETWEEN " & StringaData(DateSerial(Year(ArrDate(i - 1)), Month(ArrDate(i - 1)), 1))
+                        sql = sql & vbCrLf & " where      (Inizio BETWEEN " & StringaData(DateSerial(Year(ArrDate(i - 1)), Month(ArrDate(i - 1)), Day(ArrDate(i - 1)) + 1))
                         sql = sql & vbCrLf & " AND "
                         If i <> 12 Then
                             sql = sql & StringaData(ArrDate(i))
@@ -333,7 +335,7 @@ errori:
                         rrcd3.Fields.Item("Inizio").Value = F_DateStartContab(Id_Progetto)
                         rrcd3.Fields.Item("Fine").Value = DateSerial(Year(ArrDate(1)), Month(ArrDate(1)), Day(ArrDate(1)))
                     Case Else
-                        rrcd3.Fields.Item("Inizio").Value = DateSerial(Year(ArrDate(i - 1)), Month(ArrDate(i - 1)), Day(System.DateTime.FromOADate(ArrDate(i - 1).ToOADate + 1)))
+                        rrcd3.Fields.Item("Inizio").Value = DateSerial(Year(ArrDate(i - 1)), Month(ArrDate(i - 1)), Day(ArrDate(i - 1)) + 1)
                         If i <> 12 Then
                             rrcd3.Fields.Item("Fine").Value = ArrDate(i)
                         Else
@@ -370,7 +372,7 @@ errori:
                 sql = " update PartitaDoppia set  "
                 sql = sql & vbCrLf & " europrelievi = round(importoprelievi * 1000000/  (" & TASSOCONVERSIONE & "), 2),"
                 sql = sql & vbCrLf & " eurodepositi = round(importodepositi * 1000000/  (" & TASSOCONVERSIONE & "), 2)"
-                sql = sql & vbCrLf & ", tassocambio = round(" & TASSOCONVERSIONE & "/1000000, 4)"
+                sql = sql & vbCrLf & ", tassocambio = round(" & TASSOCONVERSIONE & "/1000000.0, 4)"
                 sql = sql & vbCrLf & " where "
                 sql = sql & vbCrLf & " (Definito =0 or Definito is null) "
                 sql = sql & vbCrLf & " and "
@@ -492,7 +494,7 @@ uscita:
 
 errori:
         MsgBox(Err.Description)
-        Resume Next
+        Resume uscita
 
     End Sub
 
