@@ -12,6 +12,7 @@ Friend Class Cambi_ApplicaUICFree
 
         Dim Tasso As Double
         Dim DataCambio As Date
+        Dim Fallito As Boolean
 
         If IsNt(Today) Then Exit Sub
         If Not IsDate(F_DataEsercizio()) Then Exit Sub
@@ -54,6 +55,7 @@ L0:
 
 
         rrcd20.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+        If rrcd20.State = ObjectStateEnum.adStateClosed Then GoTo L2
         Passi = 0
         Passo_attuale = 0
 
@@ -83,10 +85,10 @@ L0:
 
         Do Until rrcd20.EOF
 
-            Tasso = rrcd20.Fields("Tasso").Value
+            If IsDBNull(rrcd20.Fields("Tasso").Value) Then Tasso = 1 Else Tasso = rrcd20.Fields("Tasso").Value
 
             DataCambio = rrcd20.Fields("Inizio").Value
-            Tasso = rrcd20.Fields("Tasso").Value
+            If IsDBNull(rrcd20.Fields("Tasso").Value) Then Tasso = 1 Else Tasso = rrcd20.Fields("Tasso").Value
 
             ' A null rate is treated as 1, so the euro amounts equal the currency amounts.
             If IsNt(Tasso) Then Tasso = 1
@@ -121,6 +123,7 @@ L0:
 
             sql = sql & vbCrLf & " and (idValuta = " & rrcd20.Fields("IdValuta").Value & " )"
 
+            Fallito = False
             cn.Execute(sql)
 
             '* RESTITUISCI LE EURO COMPRENSIVE DELLE DECIMALI
@@ -131,6 +134,7 @@ L0:
             ' 1.123456).
             sql = sql & vbCrLf & " TassoCambio = TassoCambio /1000000"
             sql = sql & vbCrLf & " where "
+            sql = sql & vbCrLf & " (Correzione=0 and  Definito=0) and "
             sql = sql & vbCrLf & "  ( "
 
             If Check2.CheckState = 1 Then
@@ -147,7 +151,7 @@ L0:
 
             sql = sql & vbCrLf & " and (idValuta = " & rrcd20.Fields("IdValuta").Value & " )"
 
-            cn.Execute(sql)
+            If Not Fallito Then cn.Execute(sql)
 
             Passo_attuale = Passo_attuale + Passi
 
@@ -180,6 +184,7 @@ L2:
         Resume L2
 L4:
 
+        Fallito = True
         MsgBox(Err.Description)
         ' After the message, execution carries on at the next statement, so a failing update does
         ' not stop the remaining periods.
@@ -193,10 +198,10 @@ L4:
         Dim DataFineEsercizio As String = ""
 
 
+        If MsgBox(S_ApplicoCambio, MsgBoxStyle.YesNo) = MsgBoxResult.No Then Exit Sub
+
         Cursor = System.Windows.Forms.Cursors.AppStarting
         ProgressBar1.Visible = True
-
-        If MsgBox(S_ApplicoCambio, MsgBoxStyle.YesNo) = MsgBoxResult.No Then Exit Sub
         AggiornaDataFatturaNull()
 
 
