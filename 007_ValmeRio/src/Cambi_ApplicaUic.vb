@@ -82,9 +82,10 @@ Friend Class Cambi_ApplicaUic
         Do Until rrcd20.EOF
 
 
-            Cambi = rrcd20.Fields("Tasso").Value
-            If IsNt(Cambi) Then
+            If IsNt(rrcd20.Fields("Tasso").Value) Then
                 Cambi = 1
+            Else
+                Cambi = rrcd20.Fields("Tasso").Value
             End If
 
             ' The rate is scaled by 1,000,000 and rounded to a whole number, so the literal placed
@@ -96,7 +97,7 @@ Friend Class Cambi_ApplicaUic
             sql = " update PartitaDoppia set  "
             sql = sql & vbCrLf & " europrelievi = round(importoprelievi * 1000000/ " & Cambi & ", 2),"
             sql = sql & vbCrLf & " eurodepositi = round(importodepositi * 1000000/ " & Cambi & ", 2)"
-            sql = sql & vbCrLf & ", tassocambio = round(" & Cambi & "/1000000, 4)"
+            sql = sql & vbCrLf & ", tassocambio = round(" & Cambi & "/1000000.0, 4)"
 
             sql = sql & vbCrLf & " where "
             ' Only entries that are not finalized, have SezIva 0 or null, belong to the project
