@@ -16,8 +16,8 @@ Friend Class CambiaIsoValuta
 	Dim P As Double
 	
 	''' <summary>
-	''' Inizio and Fine are form fields, so they keep their values across repeated runs of Command1
-	''' on the same form.
+	''' Inizio and Fine are form fields; Command1 clears them before each run's postings on the
+	''' same form.
 	''' </summary>
 	Dim Inizio As Integer
 	Dim Fine As Integer
@@ -71,7 +71,7 @@ Friend Class CambiaIsoValuta
                 sql = sql & vbNewLine & " AND ImportoDepositi IS NULL"
 
                 ' From here, any failing statement shows its description, calls Close_rrcd and
-                ' resumes at the next statement. Later updates and the postings still run after an
+                ' ends the run. Later updates and the postings do not run after an
                 ' error.
                 On Error GoTo ErrorHandler
                 EseguiSqlComm(sql)
@@ -209,9 +209,13 @@ Friend Class CambiaIsoValuta
 
                 On Error GoTo ErrorHandler
                 EseguiSqlComm(sql)
+            Else
+                Exit Sub
             End If
-            ' This balance query and the postings run inside the Else whatever the answer to
-            ' S_Salvo; only the re-tagging updates depend on Yes.
+            Inizio = 0
+            Fine = 0
+            ' This balance query and the postings run only when the answer to
+            ' S_Salvo is Yes.
             sql = " select"
             ' Aggiorna_Lgg reads the alias Reendiconto by that exact spelling, so rename both
             ' together. In SQL a record whose DareRendiconto or AvereRendiconto is NULL adds
@@ -271,14 +275,14 @@ Friend Class CambiaIsoValuta
 ErrorHandler:
         MsgBox(Err.Description)
         Call Close_rrcd()
-        Resume Next
+        Exit Sub
     End Sub
     ''' <summary>
     ''' Posts the conversion for the current rrcd1 group. It uses two transaction numbers: one for a
     ''' closing pair in the old currency and one for a reopening pair in C_Valuta. Each pair is the
     ''' account line plus a mirror line on C_ContoAppoggio. Errors raised before the On Error Resume
     ''' Next below go to whatever setting Command1_Click has active at the call. With ErrorHandler
-    ''' active, Resume Next continues after the call, so this group's remaining records are not
+    ''' active, the run ends there, so this group's remaining records are not
     ''' written.
     ''' </summary>
     Private Sub Aggiorna_Lgg()
