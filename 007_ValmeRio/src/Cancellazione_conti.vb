@@ -8,7 +8,7 @@ Friend Class Cancellazione_conti
 	Inherits System.Windows.Forms.Form
 	''' <summary>
 	''' Ids of the selected project and account, used by every query and delete below. They are set
-	''' to 0 after a delete or when no value is held.
+	''' to 0 after a delete or when no value is held; the account id is also set to 0 when the project changes.
 	''' </summary>
 	Dim C_Progetto As Double
 	Dim C_Conto As Double
@@ -232,6 +232,7 @@ Private Sub Command4_Click(ByVal eventSender As System.Object, ByVal eventArgs A
         End If
 
         C_Progetto = DCProgetto.SelectedValue
+        C_Conto = 0
         DCProgetto.Text = DCProgetto.GetItemText(DCProgetto.SelectedItem)
 
 
