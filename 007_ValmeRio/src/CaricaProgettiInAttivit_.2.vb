@@ -14,10 +14,12 @@ Partial Module CaricaProgettiInAttività
         ' The queries and inserts below use the literal 10000001 rather than this variable.
         ' Changing the project means changing every occurrence.
         Id_Progetto = 10000001
-        ' Any failing statement jumps to errHand, which shows the message and resumes at the next
-        ' line. If the view does not exist yet, this drop shows an error and the run carries on.
+        ' Any failing statement jumps to errHand, which shows the message and stops the run. If
+        ' the view does not exist yet, this drop fails silently and the run carries on.
+        On Error Resume Next
         sql = "drop view TotaliMensiliOng"
         EseguiSqlComm(sql)
+        On Error GoTo errHand
 
         ' Net amount per project, currency, account, sede and year: deposits minus withdrawals,
         ' both in the original currency and in euro.
@@ -83,6 +85,13 @@ Partial Module CaricaProgettiInAttività
 
         End If
         sql = sql + vbCrLf + "))"
+        sql = sql + vbCrLf + " and not exists (select numerotransazione from partitadoppia b"
+        sql = sql + vbCrLf + " inner join contatti on  b.idcontatto= contatti.idcontatto"
+        sql = sql + vbCrLf + " where b.numerotransazione = partitadoppia.numerotransazione "
+        sql = sql + vbCrLf + " and b.idsede = partitadoppia.idsede "
+        sql = sql + vbCrLf + " And (((contatti.idtipoanagrafica =7 ) or (contatti.idstato> 1) or (contatti.idsede> 1))"
+        sql = sql + vbCrLf + " or ((not contatti.idtipoanagrafica =7 ) and (contatti.idstato= 1) and (contatti.idsede= 1)))"
+        sql = sql + vbCrLf + " And b.Idcontatto > 0 )"
         sql = sql + vbCrLf + " GROUP BY "
         sql = sql + vbCrLf + " partitadoppia.idprogetto , "
         sql = sql + vbCrLf + " partitadoppia.idValuta , "
@@ -241,8 +250,14 @@ Partial Module CaricaProgettiInAttività
         sql = sql + vbCrLf + " b.idconto = " & Id_contoApertura()
         sql = sql + vbCrLf + " or b.idconto = " & Id_contoChiusuraE()
         sql = sql + vbCrLf + " or b.idconto = " & Id_contoChiusuraP()
-        sql = sql + vbCrLf + " or b.idconto = " & F_ContoAvanzoEsercizioE()
-        sql = sql + vbCrLf + " or b.idconto = " & F_ContoAvanzoEsercizioP()
+        If Not IsNt(F_ContoAvanzoEsercizioE()) Then
+            sql = sql + vbCrLf + " or b.idconto = " & F_ContoAvanzoEsercizioE()
+
+        End If
+        If Not IsNt(F_ContoAvanzoEsercizioP()) Then
+            sql = sql + vbCrLf + " or b.idconto = " & F_ContoAvanzoEsercizioP()
+
+        End If
         sql = sql + vbCrLf + "))"
         sql = sql + vbCrLf + " GROUP BY "
         sql = sql + vbCrLf + " partitadoppia.idprogetto , "
@@ -379,8 +394,14 @@ Partial Module CaricaProgettiInAttività
         sql = sql + vbCrLf + " b.idconto = " & Id_contoApertura()
         sql = sql + vbCrLf + " or b.idconto = " & Id_contoChiusuraE()
         sql = sql + vbCrLf + " or b.idconto = " & Id_contoChiusuraP()
-        sql = sql + vbCrLf + " or b.idconto = " & F_ContoAvanzoEsercizioE()
-        sql = sql + vbCrLf + " or b.idconto = " & F_ContoAvanzoEsercizioP()
+        If Not IsNt(F_ContoAvanzoEsercizioE()) Then
+            sql = sql + vbCrLf + " or b.idconto = " & F_ContoAvanzoEsercizioE()
+
+        End If
+        If Not IsNt(F_ContoAvanzoEsercizioP()) Then
+            sql = sql + vbCrLf + " or b.idconto = " & F_ContoAvanzoEsercizioP()
+
+        End If
         sql = sql + vbCrLf + "))"
         sql = sql + vbCrLf + " GROUP BY "
         sql = sql + vbCrLf + " partitadoppia.idprogetto , "
@@ -461,10 +482,14 @@ Partial Module CaricaProgettiInAttività
 
         Exit Sub
 errHand:
-        ' A failure in any step, including inside a loop, is reported and then skipped. The
-        ' remaining steps still run, so the forecast can end up partly written.
+        ' A failure in any step, including inside a loop, is reported and the run stops, so the
+        ' forecast can end up partly written.
         MsgBox(Err.Description)
-        Resume Next
+        If rrcd1.State = ObjectStateEnum.adStateOpen Then
+            If rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        If rrcd5.State = ObjectStateEnum.adStateOpen Then rrcd5.Close()
     End Sub
 
 
