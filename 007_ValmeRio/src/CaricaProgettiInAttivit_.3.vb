@@ -235,8 +235,12 @@ Partial Module CaricaProgettiInAttività
         sql = sql & vbCrLf & " b.idconto = " & Id_contoApertura()
         sql = sql & vbCrLf & " or b.idconto = " & Id_contoChiusuraE()
         sql = sql & vbCrLf & " or b.idconto = " & Id_contoChiusuraP()
-        sql = sql & vbCrLf & " or b.idconto = " & F_ContoAvanzoEsercizioE()
-        sql = sql & vbCrLf & " or b.idconto = " & F_ContoAvanzoEsercizioP()
+        If Not IsNt(F_ContoAvanzoEsercizioE()) Then
+            sql = sql & vbCrLf & " or b.idconto = " & F_ContoAvanzoEsercizioE()
+        End If
+        If Not IsNt(F_ContoAvanzoEsercizioP()) Then
+            sql = sql & vbCrLf & " or b.idconto = " & F_ContoAvanzoEsercizioP()
+        End If
         sql = sql & vbCrLf & "))"
 
         sql = sql & vbCrLf & " GROUP BY "
@@ -368,8 +372,12 @@ Partial Module CaricaProgettiInAttività
         sql = sql & vbCrLf & " b.idconto = " & Id_contoApertura()
         sql = sql & vbCrLf & " or b.idconto = " & Id_contoChiusuraE()
         sql = sql & vbCrLf & " or b.idconto = " & Id_contoChiusuraP()
-        sql = sql & vbCrLf & " or b.idconto = " & F_ContoAvanzoEsercizioE()
-        sql = sql & vbCrLf & " or b.idconto = " & F_ContoAvanzoEsercizioP()
+        If Not IsNt(F_ContoAvanzoEsercizioE()) Then
+            sql = sql & vbCrLf & " or b.idconto = " & F_ContoAvanzoEsercizioE()
+        End If
+        If Not IsNt(F_ContoAvanzoEsercizioP()) Then
+            sql = sql & vbCrLf & " or b.idconto = " & F_ContoAvanzoEsercizioP()
+        End If
         sql = sql & vbCrLf & "))"
 
         sql = sql & vbCrLf & " GROUP BY "
@@ -521,6 +529,7 @@ Partial Module CaricaProgettiInAttività
         sql = sql & vbCrLf & " SUM(PrezzoBudget) As Expr1"
         sql = sql & vbCrLf & " From ProgettiDettaglioAttività"
         sql = sql & vbCrLf & " inner join progetti on progetti.id = ProgettiDettaglioAttività.IdProposta"
+        sql = sql & vbCrLf & " where year(ProgettiDettaglioAttività.StartDate) = " & Anno + 1
         sql = sql & vbCrLf & " GROUP BY "
         sql = sql & vbCrLf & " IdProposta, "
         sql = sql & vbCrLf & " StartDate, "
