@@ -57,6 +57,14 @@ Partial Module CaricaProgettiInAttività
         sql = sql + vbCrLf + " and Year(DataTransazione) = " & Anno
         sql = sql + vbCrLf + " And (conti.IdMastro = 4)"
         sql = sql + vbCrLf + " And (conti.Idprogetto = 10000001)"
+        ' Transactions that the second or third definition counts are left to them.
+        sql = sql + vbCrLf + " and not exists (select numerotransazione from partitadoppia b"
+        sql = sql + vbCrLf + " inner join contatti on  b.idcontatto= contatti.idcontatto"
+        sql = sql + vbCrLf + " where b.numerotransazione = partitadoppia.numerotransazione "
+        sql = sql + vbCrLf + " and b.idsede = partitadoppia.idsede "
+        sql = sql + vbCrLf + " And (((contatti.idtipoanagrafica =7 ) or (contatti.idstato> 1) or (contatti.idsede> 1))"
+        sql = sql + vbCrLf + " or ((not contatti.idtipoanagrafica =7 ) and (contatti.idstato= 1) and (contatti.idsede= 1)))"
+        sql = sql + vbCrLf + " And b.Idcontatto > 0 )"
         ' Excludes any transaction that has a leg on the transit account. Which transit account
         ' applies depends on F_UsaCaEconomico.
         sql = sql + vbCrLf + " and not exists (select numerotransazione from partitadoppia b"
@@ -575,8 +583,8 @@ Partial Module CaricaProgettiInAttività
 
         Next i
         ' Only PrezzoBudget is summed, so B.09 rows, which carry their amount in PrezzoALavoro,
-        ' add nothing to Budget or BudgetEuro. The grouping takes every detail row of the
-        ' proposal, not only those of year Anno + 1.
+        ' add nothing to Budget or BudgetEuro. The grouping takes only the detail rows of the
+        ' proposal in year Anno + 1.
         sql = "INSERT INTO "
         sql = sql + vbCrLf + " Previsionale"
         sql = sql + vbCrLf + " ("
@@ -609,6 +617,7 @@ Partial Module CaricaProgettiInAttività
         sql = sql + vbCrLf + " SUM(PrezzoBudget) As Expr1"
         sql = sql + vbCrLf + " From ProgettiDettaglioAttività"
         sql = sql + vbCrLf + " inner join progetti on progetti.id = ProgettiDettaglioAttività.IdProposta"
+        sql = sql + vbCrLf + " where year(ProgettiDettaglioAttività.StartDate) = " & Anno + 1
         sql = sql + vbCrLf + " GROUP BY "
         sql = sql + vbCrLf + " IdProposta, "
         sql = sql + vbCrLf + " StartDate, "
