@@ -139,9 +139,10 @@ Partial Module CaricaProgettiInAttività
                 Do Until rrcd5.EOF = True
                     TblOutput = "select * from ProgettiDettaglioAttività" _
                 & " where " _
-                & "idconto = " & rrcd5.Fields("idconto").Value
+                & "idconto = " & rrcd5.Fields("idconto").Value _
+                & " and idProposta = " & rrcd25.Fields("id").Value
                     rrcd1.Open(TblOutput, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
-                    ' Any existing activity row for this idconto skips generation for the account,
+                    ' Any existing activity row of this project for this idconto skips generation for the account,
                     ' so its rows are not created a second time on a rerun.
                     If rrcd1.EOF = False Then
 
@@ -224,7 +225,7 @@ Partial Module CaricaProgettiInAttività
 
                             ' Budget periods are numbered from 1 while DateArray starts at 0, so
                             ' period i reads F_BudgetInterim(i + 1).
-                            PrezzoProporzionato = F_BudgetInterim(i + 1, Nome_tabella, F_ValutaReport(rrcd5.Fields("id").Value), rrcd5.Fields("idconto").Value)
+                            PrezzoProporzionato = F_BudgetInterim(i + 1, Nome_tabella, F_ValutaReport(rrcd25.Fields("id").Value), rrcd5.Fields("idconto").Value)
                             ' Daily rate, with the period's budget spread evenly over its days:
                             ' 9000 / 90 = 100. The division is in Decimal and nothing is rounded
                             ' until the row amounts.
@@ -234,9 +235,9 @@ Partial Module CaricaProgettiInAttività
                             'Aggiorniamo il progetto con le varie suddivisioni
                             'gestendo i casi prioritari
                             ' *****************************************************************
-                            ' Se la differenza mesi è maggiore di tre
+                            ' Se la differenza mesi è maggiore di zero
                             ' Posso associare al proponente
-                            If DifferenzaMesi > 3 Then
+                            If DifferenzaMesi > 0 Then
                                 rrcd1.AddNew()
                                 rrcd1.Fields("idProposta").Value = rrcd25.Fields("id").Value
 
@@ -269,7 +270,7 @@ Partial Module CaricaProgettiInAttività
                                 ' The own share is what is left after the others and third-party
                                 ' percentages. Example: QuotaAltri 20 and QuotaTerzi 30 leave 50,
                                 ' so 2100 splits into 1050 own, 420 others and 630 third party.
-                                QuotaSpese = 100 - rrcd5.Fields("QuotaAltri").Value - rrcd5.Fields("QuotaTerzi").Value
+                                QuotaSpese = 100 - IIf(IsNt(rrcd5.Fields("QuotaAltri").Value), 0, rrcd5.Fields("QuotaAltri").Value) - IIf(IsNt(rrcd5.Fields("QuotaTerzi").Value), 0, rrcd5.Fields("QuotaTerzi").Value)
                                 ' All four amount fields are zeroed first, so the pair not chosen
                                 ' below stays 0 instead of null.
                                 rrcd1.Fields("QuantitaALavoro").Value = 0
@@ -423,7 +424,7 @@ Partial Module CaricaProgettiInAttività
 
                             DifferenzaMesi = DateDiff("d", DatFinOrig, DataFine) + 1
                             DurataDellaSpesa = DateDiff("d", DateArray(i), DateArray(i + 1)) + 1
-                            PrezzoProporzionato = F_BudgetInterim(i + 1, Nome_tabella, F_ValutaReport(rrcd5.Fields("id").Value), rrcd5.Fields("idconto").Value)
+                            PrezzoProporzionato = F_BudgetInterim(i + 1, Nome_tabella, F_ValutaReport(rrcd25.Fields("id").Value), rrcd5.Fields("idconto").Value)
                             ' **********************************************************************************
                             ' Preso in considerazione l'aspetto del Prezzo Unitario
                             ' Idem per ore/lavoro
@@ -477,7 +478,7 @@ Partial Module CaricaProgettiInAttività
                                 End If
                                 rrcd1.Fields("IDPagamento").Value = 1
                                 rrcd1.Fields("idRisorsa").Value = 1
-                                QuotaSpese = 100 - rrcd5.Fields("QuotaAltri").Value - rrcd5.Fields("QuotaTerzi").Value
+                                QuotaSpese = 100 - IIf(IsNt(rrcd5.Fields("QuotaAltri").Value), 0, rrcd5.Fields("QuotaAltri").Value) - IIf(IsNt(rrcd5.Fields("QuotaTerzi").Value), 0, rrcd5.Fields("QuotaTerzi").Value)
                                 rrcd1.Fields("QuantitaALavoro").Value = 0
                                 rrcd1.Fields("PrezzoALavoro").Value = 0
                                 rrcd1.Fields("QuantitaBudget").Value = 0
@@ -616,10 +617,12 @@ Partial Module CaricaProgettiInAttività
                                 ' taking in the end month as a whole.
                                 DatFin = DateSerial(Year(DateArray(i + 1)), Month(DateArray(i + 1)), Day(DateArray(i + 1)))
                             End If
+                            ' A third segment that would start after its end produces no rows.
+                            If Datainizio > DatFin Then GoTo SaltaMese
                             mesi = DateDiff("m", Datainizio, DatFin) + 1
 
                             DurataDellaSpesa = DateDiff("d", DateArray(i), DateArray(i + 1)) + 1
-                            PrezzoProporzionato = F_BudgetInterim(i + 1, Nome_tabella, F_ValutaReport(rrcd5.Fields("id").Value), rrcd5.Fields("idconto").Value)
+                            PrezzoProporzionato = F_BudgetInterim(i + 1, Nome_tabella, F_ValutaReport(rrcd25.Fields("id").Value), rrcd5.Fields("idconto").Value)
                             PrezzoProporzionato = PrezzoProporzionato / DurataDellaSpesa
                             DurataDellaSpesa = DateDiff("d", Datainizio, DatFin) + 1
                             ' The third segment's amount is the daily rate times its day count,
@@ -641,13 +644,10 @@ Partial Module CaricaProgettiInAttività
                             ' ********************************************************
                             If IsNt(mesi) = True Then mesi = 1
 
-                            ' On Error Resume Next stays in effect from here for the rest of the
-                            ' procedure. It also covers the first and second segments of every
-                            ' later period and account, until the On Error GoTo before the
-                            ' forecast insert replaces it. A failing AddNew, field assignment or
-                            ' Update is passed over and execution carries on with the next
-                            ' statement.
-                            On Error Resume Next
+                            ' No error handler is active while the activity rows are written, so a
+                            ' failing AddNew, field assignment or Update stops the procedure and
+                            ' reaches the caller.
+                            On Error GoTo 0
                             rrcd1.AddNew()
 
 
@@ -691,7 +691,7 @@ Partial Module CaricaProgettiInAttività
                             End If
                             rrcd1.Fields("IDPagamento").Value = 1
                             rrcd1.Fields("idRisorsa").Value = 1
-                            QuotaSpese = 100 - rrcd5.Fields("QuotaAltri").Value - rrcd5.Fields("QuotaTerzi").Value
+                            QuotaSpese = 100 - IIf(IsNt(rrcd5.Fields("QuotaAltri").Value), 0, rrcd5.Fields("QuotaAltri").Value) - IIf(IsNt(rrcd5.Fields("QuotaTerzi").Value), 0, rrcd5.Fields("QuotaTerzi").Value)
                             rrcd1.Fields("QuantitaALavoro").Value = 0
                             rrcd1.Fields("PrezzoALavoro").Value = 0
                             rrcd1.Fields("QuantitaBudget").Value = 0
@@ -839,8 +839,6 @@ SaltaMese:
                     rrcd1.Close()
                     rrcd5.MoveNext()
                 Loop
-                rrcd25.MoveNext()
-            Loop
 
             rrcd5.Close()
             ' ****************************************************************
@@ -912,8 +910,8 @@ SaltaMese:
             ' HAVING limits the grouped rows to a single project id.
             sql = sql & vbCrLf & " (IdProposta = " & rrcd25.Fields("id").Value & " )"
 
-            ' Errorhandler only runs Resume Next, so from here on an error still continues at the
-            ' following statement instead of leaving the Sub.
+            ' Errorhandler only runs Resume Next, so from here to the end of this project's pass an
+            ' error still continues at the following statement instead of leaving the Sub.
             On Error GoTo Errorhandler
             EseguiSqlComm(sql)
 
@@ -958,6 +956,9 @@ Prossimo_progetto:
             EseguiSqlComm("update ProgettiDettaglioAttività set PrezzoBudget = 0 where PrezzoBudget is null")
             EseguiSqlComm("update ProgettiDettaglioAttività set QuantitaALavoro = 0 where QuantitaALavoro is null")
             EseguiSqlComm("update ProgettiDettaglioAttività set PrezzoALavoro = 0 where PrezzoALavoro is null")
+            On Error GoTo 0
+                rrcd25.MoveNext()
+            Loop
 
             Close_rrcd()
         End If
