@@ -12,7 +12,7 @@ Module CaricaProgettiInStorico
         If IsNt(C_Progetto) Then Else TblInput = TblInput & " where progetti.id = " & C_Progetto : GoTo 17
         TblInput = TblInput & " where progetti.iddateproroga >= " & Year(F_DataBilancio)
 17:     rrcd25.Open(TblInput, cn, 1, 2)
-        If rrcd25.EOF Then GoTo 1
+        If rrcd25.EOF Then GoTo 18
         If Not rrcd25.EOF Then
             If IsLd("Avvia_Bilanci") Then
                 ' MoveLast lets RecordCount report every row before the step is computed;
@@ -148,7 +148,7 @@ Module CaricaProgettiInStorico
             End If
             rrcd25.MoveNext()
         Loop
-        If IsLd("Avvia_Bilanci") Then Avvia_Bilanci.ProgressBar1.Visible = False
+18:     If IsLd("Avvia_Bilanci") Then Avvia_Bilanci.ProgressBar1.Visible = False
 
         If IsLd("Avvio_previsionali") Then Avvio_Previsionali.ProgressBar3.Visible = False
 
@@ -225,6 +225,11 @@ L0:
         ' the loop that follows appends the dates left over. With 2 rows and 4 dates, rows 1–2 are
         ' rewritten and 3–4 added.
         Do Until rrcd21.EOF
+            If II >= aa Then
+                rrcd21.Delete()
+                rrcd21.MoveNext()
+                Continue Do
+            End If
             rrcd21.Fields("idprogetto").Value = id
             rrcd21.Fields("data").Value = gf(II)
             rrcd21.Fields("Note").Value = "Scadenza report periodo "
@@ -284,6 +289,11 @@ L0:
         rrcd21.MoveFirst()
         II = 0
         Do Until rrcd21.EOF
+            If II >= aa Then
+                rrcd21.Delete()
+                rrcd21.MoveNext()
+                Continue Do
+            End If
             rrcd21.Fields("idprogetto").Value = id
             rrcd21.Fields("data").Value = gf(II)
             rrcd21.Fields("Note").Value = "Approvata revisione di Budget"
