@@ -79,8 +79,9 @@ Friend Class CaricaTrainingBak
     ''' is created and the check repeated.
     ''' </summary>
     Private Sub Apri_Temp()
+        Dim creato As Boolean
 SeSql2000:
-        ApriDbSede.S_C_Temp = "Driver=SQL Server;Server=" & ApriDbSede.Nome_ServerLocal & ";UID=;PWD=;Thrusted connection=true;"
+        ApriDbSede.S_C_Temp = "Driver=SQL Server;Server=" & ApriDbSede.Nome_ServerLocal & ";UID=;PWD=;Trusted_Connection=yes;"
         On Error Resume Next
         ' Close raises an error on an already closed ADO connection, so errors are ignored here.
         cn_temp.Close()
@@ -95,12 +96,17 @@ SeSql2000:
         cn_temp.Close()
         Exit Sub
 err_Apri_Temp:
+        If creato Then GoTo err_sql
+        creato = True
+        Resume crea_temp
+crea_temp:
         On Error GoTo err_sql
         CreaDataBaseTemp.CreaDBTemp()
         ' Restarts the whole check after creating CoGeDatiTemp, so the new database is opened once
         ' more before continuing. If creation fails, err_sql closes the form.
-        Resume SeSql2000
+        GoTo SeSql2000
 err_sql:
+        ErroreConnsessione = True
         MsgBox(Err.Description & vbCrLf & "Sql non installato, impossibile continuare")
         Me.Close()
     End Sub
@@ -158,6 +164,7 @@ err_sql:
 
         Me.Refresh()
         Apri_Temp()
+        If ErroreConnsessione Then Exit Sub
 
         Sconnect = ApriDbSede.ConnServer
         ApriDbSede.S_C_sql = Sconnect
@@ -168,7 +175,7 @@ err_sql:
         ' Opening the training database doubles as an existence test. If it fails, control jumps
         ' to the SeSql2000 label inside the Else branch, so the "replace it?" prompt appears only
         ' when the database already exists.
-        On Error GoTo SeSql2000
+        On Error GoTo no_db
         NomeDataBase = "CoGeDatiTraining"
 
         Sconnect = Sconnect & "database=" & NomeDataBase
@@ -333,7 +340,7 @@ AddRec:
             sql = sql & vbCrLf & " where "
             sql = sql & vbCrLf & " dbname like '"
             sql = sql & NomeDataBase
-            sql = sql & vbCrLf & "' "
+            sql = sql & "' "
 
             rrcd1.Open(sql, cn_master, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
             If rrcd1.EOF Then
@@ -353,9 +360,9 @@ AddRec:
 
                 .Fields("nometerminale").Value = ApriDbSede.NomePc
 
-                .Fields("IndirizzoMdf").Value = ApriDbSede.F_IndirizzoMdf & NomeDataBase & ".mdf'"
+                .Fields("IndirizzoMdf").Value = ApriDbSede.F_IndirizzoMdf & NomeDataBase & ".mdf"
 
-                .Fields("IndirizzoLdf").Value = ApriDbSede.F_IndirizzoLdf() & "\" & NomeDataBase & ".ldf'"
+                .Fields("IndirizzoLdf").Value = ApriDbSede.F_IndirizzoLdf() & "\" & NomeDataBase & ".ldf"
 
                 If Not IsNothing.IsNt(Nome_Azienda.Text) Then
                     .Fields("NomeAzienda").Value = Nome_Azienda.Text
@@ -436,6 +443,7 @@ nn_c:
         cn_temp.Execute(sql)
 
         With rrcd1
+            cn_temp.Execute("delete from IndirizziServers where Id in (1, 2)")
             .Open("indirizziservers", cn_temp, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
             ' Row 1 records the shared network server and row 2 the local one. Both rows keep the
@@ -565,6 +573,8 @@ nn_c:
         MsgBox("Done")
         Me.Close()
         Exit Sub
+no_db:
+        Resume SeSql2000
 ' Reached only when the server connection fails. The name box is re-enabled so the user can retry
 ' with Enter or Tab.
 salta:
