@@ -567,8 +567,17 @@ Partial Friend Class CespitiAmmRegistra
                     If Not IsNt(Differenza) Then
                         ' The journal pair is written first so that iii holds this asset's
                         ' transaction number when Salvataggio stores it.
+                        Err.Clear()
                         Registra_PN()
-                        Salvataggio()
+                        If Err.Number = 0 Then
+                            Salvataggio()
+                        Else
+                            MsgBox(Err.Description)
+                            If rrcd4.State <> ObjectStateEnum.adStateClosed Then
+                                rrcd4.CancelUpdate()
+                                rrcd4.Close()
+                            End If
+                        End If
                     End If
                 End If
                 DataGrid1.Rows(C_rig).Selected = True
@@ -1070,7 +1079,7 @@ Partial Friend Class CespitiAmmRegistra
             DataGrid1.Columns(i).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
             DataGrid1.Columns(i).DefaultCellStyle.Format = "#,##0.00"
         Next
-        DataGrid1.Columns(i).HeaderText = "Residuo" & vbCrLf & " Amm.to €" & vbCrLf & "nell'Anno"
+        DataGrid1.Columns(14).HeaderText = "Residuo" & vbCrLf & " Amm.to €" & vbCrLf & "nell'Anno"
         For i = 15 To DataGrid1.Columns.Count - 1
             DataGrid1.Columns(i).Visible = False
         Next
