@@ -12,9 +12,8 @@ Friend Class CespitiConservazione
             If MsgBox(S_SicuroCancella, MsgBoxStyle.YesNo + MsgBoxStyle.Question) = MsgBoxResult.Yes Then
 
                 On Error Resume Next
-                ' This first removes every row whose description does not sort after '0', before
-                ' the picked row is handled.
-                sql = "delete from CespitiConservazione  where not Descrizione > '0'"
+                ' This first removes the picked row if its description does not sort after '0'.
+                sql = "delete from CespitiConservazione  where ID=" & C_tipo & " and not Descrizione > '0'"
                 EseguiSqlComm(sql)
                 ' The row is deleted only if no Cespiti or CespitiAmmortamenti row refers to its
                 ' ID. If one does, the statement removes nothing and no message is shown.
@@ -29,6 +28,7 @@ Friend Class CespitiConservazione
                 sql = sql & vbCrLf & " where CespitiConservazione.ID= CespitiAmmortamenti.idconservazione )"
 
                 EseguiSqlComm(sql)
+                Call Azzera()
 
                 Call Ridimensiona()
 
