@@ -390,9 +390,9 @@ saltaContatti:
             ' The '%' on both sides makes this a substring match: typing "ross" matches any name
             ' containing it. The typed text goes through Controlla_Likestringa before it is put
             ' into the pattern.
-            sql = sql & vbCrLf & " nomesocietà like '%" & Controlla_Likestringa(DCContatti.Text) & "%' "
+            sql = sql & vbCrLf & " (nomesocietà like '%" & Controlla_Likestringa(DCContatti.Text) & "%' "
             sql = sql & vbCrLf & " or badge like '%" & Controlla_Likestringa(DCContatti.Text) & "%' "
-            sql = sql & vbCrLf & " or NomeSocietà + ' ' + Badge like '%" & Controlla_Likestringa(DCContatti.Text) & "%' "
+            sql = sql & vbCrLf & " or NomeSocietà + ' ' + Badge like '%" & Controlla_Likestringa(DCContatti.Text) & "%') "
             sql = sql & vbCrLf & " ORDER BY NomeSocietà  + ' ' + Badge"
             CaricaCB(DCContatti, sql, "nomesocietà", "idcontatto")
 
@@ -666,10 +666,14 @@ saltaContatti:
 
         'controllo errore
         On Error Resume Next
-        ' On Error Resume Next is active, so if this delete fails the code still goes on and
-        ' closes the form. The next statement then removes only orphaned rows, so this asset's
-        ' depreciation rows stay while its own row stays.
+        ' On Error Resume Next is active, so if this delete fails the check below shows the
+        ' error and leaves the form open without touching the depreciation rows.
+        Err.Clear()
         cn.Execute("Delete from cespiti where idcespite = " & Id_Cespite)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Sub
+        End If
 
         ' This must run after the asset row is deleted. It removes every depreciation row whose
         ' idcespite no longer exists in cespiti, which catches this asset's rows and any other
