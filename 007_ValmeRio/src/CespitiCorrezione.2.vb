@@ -34,6 +34,7 @@ Partial Class CespitiCorrezione
         ' Rows are only added through this recordset; nothing it returns is read or changed.
         sql = "select * from PartitaDoppia where idtransazione =0"
         rrcd4.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+        Try
         rrcd4.AddNew()
         rrcd4.Fields("idconto").Value = C_ContoFondoAmm
         rrcd4.Fields("idContatto").Value = 0
@@ -191,8 +192,11 @@ Partial Class CespitiCorrezione
         rrcd4.Fields("IsoValuta").Value = F_ValutaIso(F_ValutaReport(rrcd4.Fields("idprogettorendiconto").Value))
         rrcd4.Fields("TassoCambio").Value = (1 * 1) / (F_TassoRendiconto(StringaValuta(rrcd4.Fields("IdValuta").Value), rrcd4.Fields("DataReport").Value, rrcd4.Fields("idprogettorendiconto").Value))
         rrcd4.Update()
-        ' Closing after both updates leaves rrcd4 free to be opened again on the next call.
-        rrcd4.Close()
+        Finally
+            ' Closing here, whether or not both updates completed, leaves rrcd4 free to be opened again on the next call.
+            If rrcd4.EditMode <> EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
+            rrcd4.Close()
+        End Try
 
     End Sub
 
