@@ -20,6 +20,7 @@ Partial Friend Class CespitiCorrezione
         ' rows are read.
         sql = "select * from PartitaDoppia where idtransazione =0"
         rrcd4.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+        Try
         rrcd4.AddNew()
         rrcd4.Fields("IdValuta").Value = C_Valuta
         rrcd4.Fields("Spunta").Value = 0
@@ -226,15 +227,19 @@ Partial Friend Class CespitiCorrezione
 
 
         rrcd4.Close()
+        Finally
+            If rrcd4.State = ADODB.ObjectStateEnum.adStateOpen Then
+                If rrcd4.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
+                rrcd4.Close()
+            End If
+        End Try
     End Sub
 
     Private Sub SalvataggioAmm()
 
 
-        ' Any failing step, such as date text that cannot be converted, is skipped and the next
-        ' statement runs. The row can therefore be saved with some fields unset, or not saved at
-        ' all.
-        On Error Resume Next
+        ' Any failing step, such as date text that cannot be converted, stops the save and the
+        ' error is passed to the caller. The recordset is closed and the pending row discarded.
 
 
         ' When IsNt holds for N_transizione, the row is stored with transaction number -1.
@@ -246,6 +251,7 @@ Partial Friend Class CespitiCorrezione
             ' If N_riga matches an existing row, that row is overwritten. Otherwise a new row is
             ' added.
             .Open("select * from cespitiammortamenti where idautonumber = " & N_riga, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+            Try
 
             If .EOF Then
 
@@ -290,11 +296,17 @@ Partial Friend Class CespitiCorrezione
             .Update()
 
             .Close()
+            Finally
+                If .State = ADODB.ObjectStateEnum.adStateOpen Then
+                    If .EditMode <> ADODB.EditModeEnum.adEditNone Then .CancelUpdate()
+                    .Close()
+                End If
+            End Try
 
         End With
 
 
-        ' The reset to 0 runs even when the save failed, because errors are skipped.
+        ' The reset to 0 runs only when the save succeeded.
         N_transizione = 0
 
 
