@@ -44,6 +44,10 @@ Partial Class CespitiCorrezione
 
         Exit Sub
 errorpath:
+        If rrcd1.State <> 0 Then
+            If rrcd1.EditMode <> 0 Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
         MsgBox("Contattare Assistenza. 1039")
     End Sub
 
@@ -190,6 +194,7 @@ errorpath:
         Exit Sub
 ' Errors before the Resume Next point end the routine with no message.
 errorpath:
+        Cs_close(cs, Command)
     End Sub
 
     Private Sub Azzera()
@@ -210,6 +215,7 @@ errorpath:
         CaricaDcBItemAmm()
         DcProgettoL1.Text = CaricaValore("progetti", "titolobreve", "id", C_ProgettoAmm)
         DcBItemFondo1.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_ContoFondoAmm)
+        DcBItemQuota1.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_ContoQuotaAmm)
     End Sub
 
     Private Sub VisualizzaAmm()
