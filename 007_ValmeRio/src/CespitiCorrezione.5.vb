@@ -110,13 +110,13 @@ Partial Friend Class CespitiCorrezione
                 End If
                 ' A transaction dated on or before LaDataDef() stops the whole save, Salvataggio
                 ' included.
-                If CDate(DataTransazione.Text) <= LaDataDef() Then DataTransazione.Focus() : Exit Sub
+                If Not IsDate(DataTransazione.Text) OrElse CDate(DataTransazione.Text) <= LaDataDef() Then DataTransazione.Focus() : Exit Sub
                 Registra_PN()
             End If
         Else
             ' On this path there is no prompt, and the date is checked before the account and
             ' contact.
-            If CDate(DataTransazione.Text) <= LaDataDef() Then DataTransazione.Focus() : Exit Sub
+            If Not IsDate(DataTransazione.Text) OrElse CDate(DataTransazione.Text) <= LaDataDef() Then DataTransazione.Focus() : Exit Sub
 
 
             If IsNothing.IsNt(C_Conto) Then
