@@ -137,10 +137,11 @@ Partial Friend Class CespitiCorrezione
 
 	Private Sub DataGrid1_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataGrid1.DoubleClick
 
-		' If there is no current row, the reads below fail and are skipped, so N_transizione and
-		' Sede_Passaggio keep their old values and VisualizzaAmm still runs.
+		' If there is no current row, the handler stops before N_transizione and Sede_Passaggio
+		' are read and before VisualizzaAmm runs.
 		On Error Resume Next
         If IsNt(DataGrid1.Rows.Count) Then Exit Sub
+        If DataGrid1.CurrentRow Is Nothing Then Exit Sub
 
         On Error Resume Next
         ' The scroll position and selected row are kept in fields before the amortisation view is
