@@ -85,7 +85,7 @@ Partial Friend Class CespitiCorrezione
             sql = sql & vbCrLf & " Idconto, "
             sql = sql & vbCrLf & " NomeConto + ' ' + ContoReport as NomeConto "
             sql = sql & vbCrLf & " From conti "
-            sql = sql & vbCrLf & " where ("
+            sql = sql & vbCrLf & " where (("
             sql = sql & vbCrLf & " (idprogetto = 10000001) "
             sql = sql & vbCrLf & " and not exists (select idconto from tipoanagrafica T"
             sql = sql & vbCrLf & " where t.idconto = conti.idconto)"
@@ -102,9 +102,10 @@ Partial Friend Class CespitiCorrezione
                 sql = sql & vbCrLf & " and not (contoreport like '%.0')"
                 sql = sql & vbCrLf & " )"
             End If
-            ' AND binds tighter than OR, so this exclusion joins only the group just before it:
-            ' the C_ProgettoAmm group when it was added, otherwise the 10000001 group. The
+            ' The project groups are bracketed together, so this exclusion applies to both the
+            ' 10000001 group and the C_ProgettoAmm group. The
             ' Id_ContoRecupero account after the OR is never filtered.
+            sql = sql & vbCrLf & " )"
             sql = sql & vbCrLf & " and not exists (select idconto from TabellaContiUtiliTransfersHq tT"
             sql = sql & vbCrLf & " where tt.idconto = conti.idconto)"
             sql = sql & vbCrLf & " or ("
@@ -123,11 +124,10 @@ Partial Friend Class CespitiCorrezione
 
         On Error Resume Next
         On Error Resume Next
-        ' The lookup always builds "nomeconto + ' ' + contoreport", but under Option15 the list
-        ' shows ContoReport first. In that case the text matches no list item and the combo shows
-        ' plain text with nothing selected.
-        DcBItemFondo1.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_ContoFondoAmm)
-        DcBItemQuota1.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_ContoQuotaAmm)
+        ' The lookup builds the text in the same order the list shows: ContoReport first under
+        ' Option15, NomeConto first otherwise.
+        DcBItemFondo1.Text = CaricaValore("conti", If(Option15.Checked, "contoreport + ' ' + nomeconto", "nomeconto + ' ' + contoreport"), "idconto", C_ContoFondoAmm)
+        DcBItemQuota1.Text = CaricaValore("conti", If(Option15.Checked, "contoreport + ' ' + nomeconto", "nomeconto + ' ' + contoreport"), "idconto", C_ContoQuotaAmm)
 
 
 
