@@ -257,10 +257,10 @@ Partial Friend Class CespitiCorrezione
     End Sub
 
     Private Sub DcBItemQuota1_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DcBItemQuota1.Enter
-        If IsNt(C_ContoQuota) = True Then
-            C_ContoQuota = 0
+        If IsNt(C_ContoQuotaAmm) = True Then
+            C_ContoQuotaAmm = 0
         End If
-        DcBItemQuota1.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_ContoQuota)
+        DcBItemQuota1.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_ContoQuotaAmm)
 
         With DcBItemQuota1
             .Select(0, Len(.Text))
@@ -422,7 +422,7 @@ Partial Friend Class CespitiCorrezione
         C_ProgettoAmm = DcProgettoL1.SelectedValue
         DcProgettoL1.Text = DcProgettoL1.GetItemText(DcProgettoL1.SelectedItem)
 
-        If IsNt(C_Progetto) = False Then
+        If IsNt(C_ProgettoAmm) = False Then
             DcProgettoL1.Text = CaricaValore("progetti", "titolobreve", "id", C_ProgettoAmm)
 
             Inizio.Focus()
@@ -433,6 +433,7 @@ Partial Friend Class CespitiCorrezione
         If IsNt(C_ProgettoAmm) = True Then
             ' When no amortisation project has been chosen, it defaults to the main project.
             C_ProgettoAmm = C_Progetto
+            DcProgettoL1.Text = CaricaValore("progetti", "titolobreve", "id", C_ProgettoAmm)
         End If
         With DcProgettoL1
             .Select(0, Len(.Text))
@@ -473,7 +474,7 @@ Partial Friend Class CespitiCorrezione
             CaricaCB(DcProgettoL0, sql, "TitoloBreve", "id")
             On Error Resume Next
             On Error Resume Next
-            DcProgettoL1.Text = CaricaValore("progetti", "titolobreve", "id", C_Progetto)
+            DcProgettoL1.Text = CaricaValore("progetti", "titolobreve", "id", C_ProgettoAmm)
         End If
     End Sub
 
