@@ -241,23 +241,24 @@ Partial Class CespitiInserimento
                 .AddNew()
             End If
 
-            ' From here to the end of the method, any failing assignment, Update or Close is
-            ' skipped without notice. A bad value in one field therefore leaves that field unset
-            ' while the rest are still saved.
-            On Error Resume Next
+            ' From here to the end of the method, if any assignment or the Update fails, the
+            ' pending changes are discarded, the recordset is closed and the error is shown, so
+            ' nothing is saved partially or silently. An empty date or accumulated depreciation box
+            ' leaves its field as it is.
+            Try
             ' iii is only assigned in Registra_PN, so the asset carries the journal number from
             ' the last time that ran.
             .Fields("numerotransazione").Value = iii
-            .Fields("dataTransazione").Value = DataTransazione.Text
+            If DataTransazione.Text <> "" Then .Fields("dataTransazione").Value = DataTransazione.Text
             .Fields("idsede").Value = Id_SedeGlobale
 
             .Fields("idorigine").Value = C_Stato
 
             .Fields("IdField").Value = C_SedeAmm
 
-            .Fields("DataInizioProcedura").Value = DataInProcedura.Text
-            .Fields("DataAcquisto").Value = DataAcquisto.Text
-            .Fields("DataInstallazione").Value = DataInstallazione.Text
+            If DataInProcedura.Text <> "" Then .Fields("DataInizioProcedura").Value = DataInProcedura.Text
+            If DataAcquisto.Text <> "" Then .Fields("DataAcquisto").Value = DataAcquisto.Text
+            If DataInstallazione.Text <> "" Then .Fields("DataInstallazione").Value = DataInstallazione.Text
             .Fields("NumeroFattura").Value = NumeroFattura.Text
             .Fields("idprogetto").Value = C_Progetto
             .Fields("idconto").Value = C_Conto
@@ -270,7 +271,7 @@ Partial Class CespitiInserimento
             .Fields("quantità").Value = Quantita.Text
 
             .Fields("QuotaAmm").Value = QuotaAmm.Text
-            .Fields("QuotaAmmAcc").Value = QuotaAmmAcc.Text
+            If QuotaAmmAcc.Text <> "" Then .Fields("QuotaAmmAcc").Value = QuotaAmmAcc.Text
             .Fields("importo").Value = Importo.Text
             .Fields("Euro").Value = Euro.Text
             .Fields("idfondo").Value = C_ContoFondo
@@ -280,6 +281,12 @@ Partial Class CespitiInserimento
             .Fields("idcespite").Value = Id_Cespite
 
             .Update()
+            Catch ex As Exception
+                If .EditMode <> ADODB.EditModeEnum.adEditNone Then .CancelUpdate()
+                .Close()
+                MsgBox(ex.Message)
+                Exit Sub
+            End Try
             .Close()
         End With
     End Sub
