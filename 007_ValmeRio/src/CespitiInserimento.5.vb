@@ -118,7 +118,7 @@ Partial Friend Class CespitiInserimento
 		End If
 	End Sub
 	Private Sub DcBItemFondo_Enter(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles DcBItemFondo.Enter
-		If IsNt(C_Conto) Then C_Conto = 0
+		If IsNt(C_ContoFondo) Then C_ContoFondo = 0
 		' This shows the fund account already set, for example by the project rule in the asset
 		' account handlers.
 		DcBItemFondo.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_ContoFondo)
@@ -449,9 +449,9 @@ l0:
 l0:
 			' The typed text goes through Controlla_Likestringa before it is placed inside the
 			' LIKE pattern. Keep that call on every term.
-			sql = sql & vbCrLf & " nomesocietà like '%" & Controlla_Likestringa(DCContatti.Text) & "%' "
+			sql = sql & vbCrLf & " (nomesocietà like '%" & Controlla_Likestringa(DCContatti.Text) & "%' "
 			sql = sql & vbCrLf & " or badge like '%" & Controlla_Likestringa(DCContatti.Text) & "%' "
-			sql = sql & vbCrLf & " or NomeSocietà + ' ' + Badge like '%" & Controlla_Likestringa(DCContatti.Text) & "%' "
+			sql = sql & vbCrLf & " or NomeSocietà + ' ' + Badge like '%" & Controlla_Likestringa(DCContatti.Text) & "%') "
 			sql = sql & vbCrLf & " ORDER BY NomeSocietà  + ' ' + Badge"
             CaricaCB(DCContatti, sql, "nomesocietà", "idcontatto")
             On Error Resume Next
