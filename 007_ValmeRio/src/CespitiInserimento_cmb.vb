@@ -108,6 +108,8 @@ Partial Friend Class CespitiInserimento
                     sql = sql & vbCrLf & " (idprogetto = 10000001) "
                     sql = sql & vbCrLf & " and not exists (select idconto from tipoanagrafica T"
                     sql = sql & vbCrLf & " where t.idconto = conti.idconto)"
+                    sql = sql & vbCrLf & " and not exists (select idconto from TabellaContiUtiliTransfersHq tT"
+                    sql = sql & vbCrLf & " where tt.idconto = conti.idconto)"
                     sql = sql & vbCrLf & " and not (contoreport like '%.0')"
                     sql = sql & vbCrLf & " )"
                     If IsNothing.IsNt(C_Progetto) = False Then
