@@ -38,7 +38,7 @@ Friend Class CespitiStatoConservazione
     ''' procedure shown on screen is recomputed on every display and is not stored by this method.
     ''' </summary>
     Private Sub Salvataggio()
-        On Error Resume Next
+        On Error GoTo ErrSalvataggio
         Dim rs As ADODB.Recordset
 
         ' A new id is computed only when Id_Cespite is empty. With Id_SedeGlobale = 3 and no
@@ -51,7 +51,7 @@ Friend Class CespitiStatoConservazione
                 If IsNothing.IsNt(rrcd2.Fields("mas").Value) Then
                     Id_Cespite = (Id_SedeGlobale * 100000) + 1
                 Else
-                    Id_Cespite = (Id_SedeGlobale * 100000) + 1 + rrcd2.Fields("mas").Value
+                    Id_Cespite = 1 + rrcd2.Fields("mas").Value
                 End If
             End If
             rrcd2.Close()
@@ -70,6 +70,15 @@ Friend Class CespitiStatoConservazione
 
         rs.Close()
         rs = Nothing
+
+        Exit Sub
+ErrSalvataggio:
+        MsgBox(Err.Description)
+        If rrcd2.State <> ObjectStateEnum.adStateClosed Then rrcd2.Close()
+        If rrcd1.State <> ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
 
     End Sub
 
