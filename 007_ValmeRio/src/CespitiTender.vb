@@ -15,12 +15,12 @@ Friend Class CespitiTender
         If Not IsNt(C_tipo) Then
             If MsgBox(S_SicuroCancella, MsgBoxStyle.YesNo + MsgBoxStyle.Question) <> MsgBoxResult.Yes Then Exit Sub
 inizio:
-            ' Any error jumps to errori, which ends the sub with no message; a delete that already
-            ' ran stays done.
+            ' Any error jumps to errori, which shows the message and reloads the grid; a delete that
+            ' already ran stays done.
             On Error GoTo errori
-            ' This runs before the selected row is deleted and removes every rule, for any funder,
-            ' whose description does not sort after '0'.
-            sql = "delete from CespitiProceduraAcquisti  where not Descrizione > '0'"
+            ' This runs before the selected row is deleted and removes it first when its description
+            ' does not sort after '0'.
+            sql = "delete from CespitiProceduraAcquisti  where ID=" & C_tipo & " and not Descrizione > '0'"
             EseguiSqlComm(sql)
 
             sql = "delete  from CespitiProceduraAcquisti  where ID=" & C_tipo
@@ -33,6 +33,8 @@ inizio:
         End If
         Exit Sub
 errori:
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
+        Ridimensiona()
     End Sub
 
     Private Sub Command2_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command2.Click
@@ -40,6 +42,7 @@ errori:
         If IsNt(C_TipoAcq) Then Exit Sub
         ' ONG with type 1 is the source series, so copying it onto itself is refused.
         If C_TipoAcq = 1 And DCFinanziatore.Text = "ONG" Then Exit Sub
+        On Error GoTo errori
         With rrcd1
             .Open("CespitiProceduraAcquisti", cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
             ' Every ONG rule of type 1 is copied, ordered by minimum, under the selected funder
@@ -73,6 +76,13 @@ errori:
         Close_rrcd()
         ' The loop leaves C_tipo on the last copied id; resetting it here keeps the next save from
         ' overwriting that row.
+        Azzera()
+        Ridimensiona()
+        Exit Sub
+errori:
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
+        If rrcd1.State <> ObjectStateEnum.adStateClosed AndAlso rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+        Close_rrcd()
         Azzera()
         Ridimensiona()
     End Sub
@@ -203,6 +213,11 @@ errori:
             Massimo.Focus()
             Exit Sub
         End If
+        If IsNt(C_TipoAcq) Then
+            Errore = True
+            DCTipoAcq.Focus()
+            Exit Sub
+        End If
 
         ' A match here stops the save with a warning and leaves Errore set.
         If F_DoubleString("CespitiConservazione", "Descrizione", "id", tipo.Text, C_tipo & "") Then
@@ -211,6 +226,8 @@ errori:
             Exit Sub
         End If
 
+        Dim Nuovo As Boolean = IsNt(C_tipo)
+        On Error GoTo errori
         ' C_tipo is 0 after Azzera or Load, which means a new rule; any other value reopens that
         ' row and overwrites it.
         If IsNt(C_tipo) Then
@@ -247,6 +264,13 @@ errori:
         Close_rrcd()
         On Error Resume Next
         Ridimensiona()
+        Exit Sub
+errori:
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
+        If rrcd1.State <> ObjectStateEnum.adStateClosed AndAlso rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+        Close_rrcd()
+        If Nuovo Then C_tipo = 0
+        Errore = True
     End Sub
 
     Private Sub CespitiTender_FormClosed(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
