@@ -140,8 +140,9 @@ Module ChiamaCorrezioneContabilità
         Dim DataT, Data As Date
         DataT = rsPartitaDoppia.Fields("dataTransazione").Value
         Data = rsPartitaDoppia.Fields("datareport").Value
-        Dim Id_progettoverifica As Double = rsPartitaDoppia.Fields("idprogettorendiconto").Value
-        If ControllaDate(DataT, Data, Id_progettoverifica, Sede_Passaggio) = False Then
+        Dim Id_progettoverifica As Double
+        If IsNt(rsPartitaDoppia.Fields("idprogettorendiconto").Value) = False Then Id_progettoverifica = rsPartitaDoppia.Fields("idprogettorendiconto").Value
+        If IsNt(rsPartitaDoppia.Fields("idprogettorendiconto").Value) = False AndAlso ControllaDate(DataT, Data, Id_progettoverifica, Sede_Passaggio) = False Then
             MsgBox(S_WrongDate)
             Errore = True
             rsPartitaDoppia.Close()
@@ -186,6 +187,7 @@ Module ChiamaCorrezioneContabilità
                 TreatForms.LoadForm("GestioneBustePagaLocoCorrezione", True)
             Else
                 Tabella_Buste = "bustedettaglio"
+                Errore = True
                 MsgBox(S_NonAutorizzato)
             End If
             Exit Sub
