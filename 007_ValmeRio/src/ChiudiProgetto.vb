@@ -54,9 +54,9 @@ Friend Class ChiudiProgetto
 		If IsNt(C_Progetto) Then Exit Sub
 		If IsNt(Iddateend.Text) Then Exit Sub
 
-		' From here on errors are not raised. The project date is written first, then the entries
-		' are marked final.
-		On Error Resume Next
+		' From here on an error is shown and the form is kept as it is. The project date is written
+		' first, then the entries are marked final.
+		On Error GoTo ErroreSalva
 		TblOutput = "update progetti"
 		TblOutput = TblOutput & " set iddate ="
 		' The date is rebuilt from its year, month and day, so the text is read once in the
@@ -78,6 +78,9 @@ Friend Class ChiudiProgetto
 		C_Progetto = 0
 		DcProgettoL.Text = ""
 		Iddateend.Text = ""
+		Exit Sub
+ErroreSalva:
+		MsgBox(Err.Description, MsgBoxStyle.Critical)
 	End Sub
 	
 	Private Sub Command4_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command4.Click
