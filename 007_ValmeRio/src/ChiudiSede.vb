@@ -48,7 +48,7 @@ Friend Class ChiudiSede
         ' Saving proceeds only when Id_SedeGlobale is 1 or F_Coordinamento returns True for it;
         ' otherwise the click does nothing.
         If (Not (Id_SedeGlobale = 1)) And Not F_Coordinamento(Id_SedeGlobale) Then Exit Sub
-        If IsNt(Iddateend.Text) Then Exit Sub
+        If IsNt(Iddateend.Text) OrElse Not IsDate(Iddateend.Text) Then Exit Sub
         ' A date earlier than LaDataDef() is refused: the box is cleared and nothing is saved.
         If CDate(Iddateend.Text) < LaDataDef() Then
             Iddateend.Text = ""
