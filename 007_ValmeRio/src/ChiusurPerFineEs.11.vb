@@ -109,9 +109,9 @@ Partial Friend Class ChiusurPerFineEs
         End If
         rrcd1.Close()
 
-        ' IncludeLeadingDigit False drops the zero before the decimal separator, so 0.5 shows as
-        ' ,50.
-        Text4.Text = FormatNumber(Diff1, 2, False)
+        ' Default formatting keeps the zero before the decimal separator, so 0.5 shows as
+        ' 0,50.
+        Text4.Text = FormatNumber(Diff1, 2)
         Exit Sub
 Uscita:
         Resume Next
