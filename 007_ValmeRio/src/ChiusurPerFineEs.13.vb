@@ -42,9 +42,9 @@ Partial Friend Class ChiusurPerFineEs
     End Sub
     Private Sub DGACaricaChiusure()
 
-        ' DataFine feeds both CDate and StringaData below; with no date the table is left as it
+        ' DataFine feeds both CDate and StringaData below; with no valid date the table is left as it
         ' is.
-        If IsNt(DataFine.Text) Then Exit Sub
+        If IsNt(DataFine.Text) OrElse Not IsDate(DataFine.Text) Then Exit Sub
 
         '*************************************************************************
         ' *************   Pulizia Tabella  ************************ 
