@@ -194,14 +194,14 @@ Partial Friend Class ChiusurPerFineEs
         Next
 
         On Error Resume Next
-        ' This scrolls to PosStart1 and selects row PosDgv1. With On Error Resume Next, an index
+        ' This scrolls to PosStart11 and selects row PosDgv11. With On Error Resume Next, an index
         ' past the last row passes without effect.
         DataGridDif2.Rows(0).Selected = False
-        If IsNt(PosDgv1) = False Then
-            DataGridDif2.FirstDisplayedScrollingRowIndex = PosStart1
+        If IsNt(PosDgv11) = False Then
+            DataGridDif2.FirstDisplayedScrollingRowIndex = PosStart11
             DataGridDif2.Rows(DataGridDif2.FirstDisplayedScrollingRowIndex).Selected = False
             DataGridDif2.Rows(0).Selected = False
-            DataGridDif2.Rows(PosDgv1).Selected = True
+            DataGridDif2.Rows(PosDgv11).Selected = True
         End If
 
     End Sub
@@ -231,7 +231,7 @@ Partial Friend Class ChiusurPerFineEs
         If IsNt(DataTransazione.Text) = True Or Not IsDate(DataTransazione.Text) Then
             Errore = True
             MsgBox(S_WrongDate)
-            DataFine.Focus()
+            DataTransazione.Focus()
             Exit Sub
         End If
 
@@ -251,7 +251,7 @@ Partial Friend Class ChiusurPerFineEs
         If IsNt(DataTransazione.Text) = True Or Not IsDate(DataTransazione.Text) Then
             Errore = True
             MsgBox(S_WrongDate)
-            DataFine.Focus()
+            DataTransazione.Focus()
             Exit Sub
         End If
 
@@ -310,6 +310,7 @@ Partial Friend Class ChiusurPerFineEs
         rrcd0.MoveFirst()
         N_Trans1 = 0
         Do While rrcd0.EOF = False
+            Err.Clear()
 
             C_valuta1 = CDbl(rrcd0.Fields("IdValuta").Value)
             C_Progetto1 = CDbl(rrcd0.Fields("idprogettorendiconto").Value)
@@ -323,12 +324,14 @@ Partial Friend Class ChiusurPerFineEs
             End If
             Importo = rrcd0.Fields("Curr").Value
             Euro = rrcd0.Fields("euro").Value
+            If Err.Number <> 0 Then GoTo ProssimoRecord1
 
             ' rrcd4 is opened on partitadoppia filtered on idtransazione = 0 before each call,
             ' with the same keyset, pessimistic cursor.
             Tbloutput1 = "select * from partitadoppia where idtransazione =0"
             rrcd4.Open(Tbloutput1, cn, ADODB.CursorTypeEnum.adOpenKeyset,
                     ADODB.LockTypeEnum.adLockPessimistic)
+            If Err.Number <> 0 Then GoTo ProssimoRecord1
 
             Call DGAChiudiSaldiDcReal(C_Progetto1, C_Comp, C_Amm, C_valuta1)
 
@@ -344,9 +347,9 @@ ProssimoRecord1:
             End If
             Me.ProgressBar1.Value = PosizioneBarra
 
-            ' Every row that reaches this line is deleted from the work table, including rows
+            ' Every row that reaches this line without an error is deleted from the work table, including rows
             ' skipped by the GoTo above. A later refresh or run never shows or posts it again.
-            rrcd0.Delete(ADODB.AffectEnum.adAffectCurrent)
+            If Err.Number = 0 Then rrcd0.Delete(ADODB.AffectEnum.adAffectCurrent)
             rrcd0.MoveNext()
         Loop
 
