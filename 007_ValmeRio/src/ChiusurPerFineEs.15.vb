@@ -8,7 +8,7 @@ Partial Friend Class ChiusurPerFineEs
         If (DataGridDif2 Is Nothing) Then Exit Sub
 
         PosStart11 = DataGridDif2.FirstDisplayedScrollingRowIndex
-        PosDgv11 = DataGridDif2.CurrentRow.Index
+        If DataGridDif2.CurrentRow IsNot Nothing Then PosDgv11 = DataGridDif2.CurrentRow.Index
 
 
 
@@ -111,7 +111,7 @@ Partial Friend Class ChiusurPerFineEs
         With dbArr11
             .Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
             If Not .EOF Then
-                Dim ImportoSalFrom As Double = .Fields("saldo").Value
+                Dim ImportoSalFrom As Double = If(IsDBNull(.Fields("saldo").Value), 0.0, .Fields("saldo").Value)
                 DGAsaldoProgetti1.Text = FormatNumber(ImportoSalFrom, 2)
             End If
             .Close()
@@ -130,7 +130,7 @@ Partial Friend Class ChiusurPerFineEs
             ' The same Recordset is reused, which works only because it was closed above.
             .Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
             If Not .EOF Then
-                Dim ImportoSalFrom As Double = .Fields("saldo").Value
+                Dim ImportoSalFrom As Double = If(IsDBNull(.Fields("saldo").Value), 0.0, .Fields("saldo").Value)
                 DGAsaldoProgettiSel.Text = FormatNumber(ImportoSalFrom, 2)
             End If
             .Close()
