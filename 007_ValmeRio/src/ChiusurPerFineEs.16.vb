@@ -62,9 +62,8 @@ Partial Class ChiusurPerFineEs
         sql = sql & vbCrLf & " , Badge"
         sql = sql & vbCrLf & " , idprogettorendiconto"
         sql = sql & vbCrLf & " , IdSedeCompetenza"
-        ' The select repeats IdSedeCompetenza here, so IdSedeAmm always holds the same value as
-        ' IdSedeCompetenza.
-        sql = sql & vbCrLf & " , IdSedeCompetenza"
+        ' IdSedeAmm is filled from the administrative office of the movements.
+        sql = sql & vbCrLf & " , IdSedeAmm"
         sql = sql & vbCrLf & " , IdValuta"
         sql = sql & vbCrLf & " , Sum(ImportoDepositi - ImportoPrelievi) AS Curr"
         sql = sql & vbCrLf & " , Sum(EuroDepositi - EuroPrelievi) AS Euro"
@@ -95,6 +94,7 @@ Partial Class ChiusurPerFineEs
         sql = sql & vbCrLf & ", Badge"
         sql = sql & vbCrLf & ", idprogettorendiconto"
         sql = sql & vbCrLf & ", IdSedeCompetenza"
+        sql = sql & vbCrLf & ", IdSedeAmm"
         sql = sql & vbCrLf & ", IdValuta"
         ' Keeps only groups whose currency total nets to exactly zero while the euro total does
         ' not. For example, 100 deposited and 100 withdrawn in a foreign currency, booked at 92
@@ -146,14 +146,14 @@ Partial Class ChiusurPerFineEs
 
                 sql = sql & vbCrLf & "      )  "
                 sql = sql & vbCrLf & "     WHERE "
-                ' Contact and badge are filtered only when the group's value is not null. For a
-                ' null group value, the update reaches every row of that account and project.
+                ' Project, contact and badge are matched on the group's value, or on null when the
+                ' group's value is null, so each row is reached only by its own group.
                 sql = sql & vbCrLf & "     (IdConto=" & rvRs22.Fields("idconto").Value & ")"
-                sql = sql & vbCrLf & "     AND (idprogettorendiconto=" & rvRs22.Fields("idprogettorendiconto").Value & ")"
-                If Not IsNt(rvRs22.Fields("IDContatto").Value) Then sql = sql & vbCrLf & "     AND (IDContatto=" & rvRs22.Fields("IDContatto").Value & ")"
+                If Not IsDBNull(rvRs22.Fields("idprogettorendiconto").Value) Then sql = sql & vbCrLf & "     AND (idprogettorendiconto=" & rvRs22.Fields("idprogettorendiconto").Value & ")" Else sql = sql & vbCrLf & "     AND (idprogettorendiconto IS NULL)"
+                If Not IsDBNull(rvRs22.Fields("IDContatto").Value) Then sql = sql & vbCrLf & "     AND (IDContatto=" & rvRs22.Fields("IDContatto").Value & ")" Else sql = sql & vbCrLf & "     AND (IDContatto IS NULL)"
                 ' Doubling single quotes keeps a badge containing an apostrophe inside the string
                 ' literal.
-                If Not IsNt(rvRs22.Fields("badge").Value) Then sql = sql & vbCrLf & "     AND (Badge='" & Replace(CStr(rvRs22.Fields("Badge").Value), "'", "''") & "')"
+                If Not IsDBNull(rvRs22.Fields("badge").Value) Then sql = sql & vbCrLf & "     AND (Badge='" & Replace(CStr(rvRs22.Fields("Badge").Value), "'", "''") & "')" Else sql = sql & vbCrLf & "     AND (Badge IS NULL)"
 
                 cn.Execute(sql)
 
@@ -168,7 +168,7 @@ Partial Class ChiusurPerFineEs
                 sql = sql & vbCrLf & "      FROM  partitadoppia"
                 sql = sql & vbCrLf & "       WHERE     (DataTransazione Between " & StringaData(Id_DataEsercizio) & " AND " & StringaData(DataFine.Text) & ") "
                 sql = sql & vbCrLf & "      AND (IDConto= " & NomeTabellaArrDC & ".IdConto)"
-                sql = sql & vbCrLf & "      AND (idprogettorendiconto=" & rvRs22.Fields("idprogettorendiconto").Value & ")"
+                If Not IsDBNull(rvRs22.Fields("idprogettorendiconto").Value) Then sql = sql & vbCrLf & "      AND (idprogettorendiconto=" & rvRs22.Fields("idprogettorendiconto").Value & ")" Else sql = sql & vbCrLf & "      AND (idprogettorendiconto IS NULL)"
                 If Not IsNt(rvRs22.Fields("IDContatto").Value) Then sql = sql & vbCrLf & "      AND (IDContatto= " & NomeTabellaArrDC & ".IDContatto)"
                 If Not IsNt(rvRs22.Fields("badge").Value) Then sql = sql & vbCrLf & "      AND (Badge = " & NomeTabellaArrDC & ".Badge)"
                 sql = sql & vbCrLf & "      And (IdSedeCompetenza = " & NomeTabellaArrDC & ".IdSedeCompetenza)"
@@ -176,9 +176,9 @@ Partial Class ChiusurPerFineEs
 
                 sql = sql & vbCrLf & "     WHERE "
                 sql = sql & vbCrLf & "      (IdConto=" & rvRs22.Fields("idconto").Value & ")"
-                sql = sql & vbCrLf & "     AND (idprogettorendiconto=" & rvRs22.Fields("idprogettorendiconto").Value & ")"
-                If Not IsNt(rvRs22.Fields("IDContatto").Value) Then sql = sql & vbCrLf & "     AND (IDContatto=" & rvRs22.Fields("IDContatto").Value & ")"
-                If Not IsNt(rvRs22.Fields("Badge").Value) Then sql = sql & vbCrLf & "     AND (Badge='" & Replace(CStr(rvRs22.Fields("Badge").Value), "'", "''") & "')"
+                If Not IsDBNull(rvRs22.Fields("idprogettorendiconto").Value) Then sql = sql & vbCrLf & "     AND (idprogettorendiconto=" & rvRs22.Fields("idprogettorendiconto").Value & ")" Else sql = sql & vbCrLf & "     AND (idprogettorendiconto IS NULL)"
+                If Not IsDBNull(rvRs22.Fields("IDContatto").Value) Then sql = sql & vbCrLf & "     AND (IDContatto=" & rvRs22.Fields("IDContatto").Value & ")" Else sql = sql & vbCrLf & "     AND (IDContatto IS NULL)"
+                If Not IsDBNull(rvRs22.Fields("Badge").Value) Then sql = sql & vbCrLf & "     AND (Badge='" & Replace(CStr(rvRs22.Fields("Badge").Value), "'", "''") & "')" Else sql = sql & vbCrLf & "     AND (Badge IS NULL)"
 
                 cn.Execute(sql)
 
@@ -201,9 +201,9 @@ Partial Class ChiusurPerFineEs
 
                 sql = sql & vbCrLf & "WHERE "
                 sql = sql & vbCrLf & "      (IdConto=" & rvRs22.Fields("idconto").Value & ")"
-                sql = sql & vbCrLf & "     AND (idprogettorendiconto=" & rvRs22.Fields("idprogettorendiconto").Value & ")"
-                If Not IsNt(rvRs22.Fields("IDContatto").Value) Then sql = sql & vbCrLf & "     AND (IDContatto=" & rvRs22.Fields("IDContatto").Value & ")"
-                If Not IsNt(rvRs22.Fields("Badge").Value) Then sql = sql & vbCrLf & "     AND (Badge='" & Replace(CStr(rvRs22.Fields("Badge").Value), "'", "''") & "')"
+                If Not IsDBNull(rvRs22.Fields("idprogettorendiconto").Value) Then sql = sql & vbCrLf & "     AND (idprogettorendiconto=" & rvRs22.Fields("idprogettorendiconto").Value & ")" Else sql = sql & vbCrLf & "     AND (idprogettorendiconto IS NULL)"
+                If Not IsDBNull(rvRs22.Fields("IDContatto").Value) Then sql = sql & vbCrLf & "     AND (IDContatto=" & rvRs22.Fields("IDContatto").Value & ")" Else sql = sql & vbCrLf & "     AND (IDContatto IS NULL)"
+                If Not IsDBNull(rvRs22.Fields("Badge").Value) Then sql = sql & vbCrLf & "     AND (Badge='" & Replace(CStr(rvRs22.Fields("Badge").Value), "'", "''") & "')" Else sql = sql & vbCrLf & "     AND (Badge IS NULL)"
 
                 cn.Execute(sql)
 
@@ -229,9 +229,8 @@ Partial Class ChiusurPerFineEs
         Else
 
             Dim rvRs As ADODB.Recordset = rrcd0
-            ' One pass runs per office and badge pair, but the outer update filters only on
-            ' office. Every row of an office is recomputed once per badge in it, and because Saldo
-            ' is assigned, the last pass wins.
+            ' One pass runs per office and badge pair, and the outer update filters on both, so
+            ' every row is recomputed once, by its own pair.
             rvRs.Open("Select idsedecompetenza, Badge from " & NomeTabellaArrDC & " GROUP BY IdSedeCompetenza, Badge", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             While Not rvRs.EOF
 
@@ -250,6 +249,7 @@ Partial Class ChiusurPerFineEs
 
                 sql = sql & vbCrLf & "     WHERE "
                 sql = sql & vbCrLf & "      (IDSedeCompetenza = " & rvRs.Fields(0).Value & ") "
+                If Not IsDBNull(rvRs.Fields("badge").Value) Then sql = sql & vbCrLf & "      AND (Badge='" & Replace(CStr(rvRs.Fields("Badge").Value), "'", "''") & "')" Else sql = sql & vbCrLf & "      AND (Badge IS NULL)"
                 cn.Execute(sql)
 
 
