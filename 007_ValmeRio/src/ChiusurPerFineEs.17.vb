@@ -192,7 +192,7 @@ Partial Class ChiusurPerFineEs
 
         ' Fill Saldo for rows without a Badge with the euro total for the year. The subquery does
         ' not match on project, so the total covers every project with the same keys. A NULL
-        ' IDContatto never equals itself, so such rows get NULL here.
+        ' IDContatto is matched to a NULL IDContatto.
         sql = " UPDATE " & NomeTabellaArrDC & " SET Saldo ="
         sql = sql & vbCrLf & " (SELECT        SUM(EuroDepositi - EuroPrelievi) AS Expr1"
         sql = sql & vbCrLf & "      FROM           partitadoppia AS P"
@@ -200,7 +200,7 @@ Partial Class ChiusurPerFineEs
 
         sql = sql & vbCrLf & "      AND (idgruppo = " & NomeTabellaArrDC & ".idgruppo) "
         sql = sql & vbCrLf & "      AND (IDConto = " & NomeTabellaArrDC & ".IDConto) "
-        sql = sql & vbCrLf & "      AND (IDContatto = " & NomeTabellaArrDC & ".IDContatto)"
+        sql = sql & vbCrLf & "      AND ((IDContatto = " & NomeTabellaArrDC & ".IDContatto) OR (IDContatto Is Null AND " & NomeTabellaArrDC & ".IDContatto Is Null))"
         sql = sql & vbCrLf & "      AND (IDSedeCompetenza = " & NomeTabellaArrDC & ".IDSedeCompetenza) "
         sql = sql & vbCrLf & "      AND (IdSedeAmm = " & NomeTabellaArrDC & ".IdSedeAmm) "
         sql = sql & vbCrLf & "      AND (IdValuta = " & NomeTabellaArrDC & ".IdValuta) "
