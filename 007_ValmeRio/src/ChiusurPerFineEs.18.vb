@@ -118,7 +118,7 @@ Partial Friend Class ChiusurPerFineEs
         For i = 13 To 14
             DataGridGV.Columns(i).ReadOnly = False
         Next
-        For i = 15 To DataGrid1.Columns.Count - 1
+        For i = 15 To DataGridGV.Columns.Count - 1
             DataGridGV.Columns(i).ReadOnly = True
         Next
         DataGridGV.Columns(0).Visible = False
@@ -264,7 +264,7 @@ Partial Friend Class ChiusurPerFineEs
         If IsNumeric(soldo) Then
             ' With a culture that uses a comma as the decimal separator, this makes "12.5" become
             ' "12,5", which CDbl reads as 12.5.
-            soldo = Replace(soldo, ".", ",")
+            soldo = Replace(soldo, ".", System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator)
             Dim dbl As Double = CDbl(soldo)
             soldo = CStr(dbl)
         End If
