@@ -182,10 +182,10 @@ Partial Friend Class ChiusurPerFineEs
                             Errore = True
                             MsgBox(S_SelProj)
                         Else
-                            If IsNt(DataTransazione.Text) Then
+                            If IsNt(DataTransazione.Text) Or IsDate(DataTransazione.Text) = False Then
                                 DataTransazione.Focus()
                                 Errore = True
-                                MsgBox(S_SelProj)
+                                MsgBox(S_WrongDate)
                             Else
                                 ' DataFine must parse as a date, because every posting call
                                 ' converts it with CDate.
