@@ -48,7 +48,7 @@ Partial Friend Class ChiusurPerFineEs
         DataGridCApp.Height = VDiffCambio1.Height - DataGridCApp.Top - 60
         DataGridCApp.Width = VDiffCambio1.Width - 12
 
-        DataGridChiusuraEvdarex.Height = VDiffCambio1.Height - DataGridCApp.Top - 60
+        DataGridChiusuraEvdarex.Height = VDiffCambio1.Height - DataGridChiusuraEvdarex.Top - 60
         DataGridChiusuraEvdarex.Width = VDiffCambio1.Width - 12
 
         DataGridDiffC.Height = VDiffCambio1.Height - DataGridDiffC.Top - 60
