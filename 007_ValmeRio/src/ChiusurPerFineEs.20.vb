@@ -99,7 +99,7 @@ Partial Friend Class ChiusurPerFineEs
 
         End If
 
-        If Not IsNt(C_ValutaOr) Then
+        If Not IsNt(C_ValutaOr) And IsNt(C_ValutaDest) Then
             sql = sql & vbCrLf & " and   (idvaluta=" & C_ValutaOr & ")"
         End If
         sql = sql & vbCrLf & " )"
@@ -169,14 +169,14 @@ Partial Friend Class ChiusurPerFineEs
             sql = sql & vbCrLf & " From Partitadoppia P"
             sql = sql & vbCrLf & "   WHERE IdConto = Chiusura" & NomePc & ".IdConto"
             sql = sql & vbCrLf & "   AND IDgruppo = Chiusura" & NomePc & ".IDgruppo"
-            sql = sql & vbCrLf & "   AND IDContatto = Chiusura" & NomePc & ".IDContatto"
+            sql = sql & vbCrLf & "   AND (IDContatto = Chiusura" & NomePc & ".IDContatto OR (IDContatto IS NULL AND Chiusura" & NomePc & ".IDContatto = 0))"
             sql = sql & vbCrLf & "   AND IDValuta = Chiusura" & NomePc & ".IDValuta"
             sql = sql & vbCrLf & "   AND IDsedecompetenza = Chiusura" & NomePc & ".IDsedecompetenza"
             sql = sql & vbCrLf & "   AND IDsedeamm = Chiusura" & NomePc & ".IDsedeamm"
             sql = sql & vbCrLf & "   AND IdProgetto = Chiusura" & NomePc & ".IdProgetto"
             sql = sql & vbCrLf & "   AND IdProgettoRendiconto = Chiusura" & NomePc & ".IdProgettoRendiconto"
-            ' Equality never matches NULL. Rows with a NULL badge or contact get a NULL sum here,
-            ' which the step after this block turns into 0.
+            ' Equality never matches NULL. Rows with a NULL badge get a NULL sum here, which the
+            ' statements without the badge match further below fill in.
             sql = sql & vbCrLf & "   AND Badge = Chiusura" & NomePc & ".Badge"
 
             sql = sql & vbCrLf & " AND NOT EXISTS (Select Numerotransazione from partitadoppia B"
@@ -196,7 +196,7 @@ Partial Friend Class ChiusurPerFineEs
 
             sql = sql & vbCrLf & "   WHERE IdConto = Chiusura" & NomePc & ".IdConto"
             sql = sql & vbCrLf & "   AND IDgruppo = Chiusura" & NomePc & ".IDgruppo"
-            sql = sql & vbCrLf & "   AND IDContatto = Chiusura" & NomePc & ".IDContatto"
+            sql = sql & vbCrLf & "   AND (IDContatto = Chiusura" & NomePc & ".IDContatto OR (IDContatto IS NULL AND Chiusura" & NomePc & ".IDContatto = 0))"
             sql = sql & vbCrLf & "   AND IDValuta = Chiusura" & NomePc & ".IDValuta"
             sql = sql & vbCrLf & "   AND IDsedecompetenza = Chiusura" & NomePc & ".IDsedecompetenza"
             sql = sql & vbCrLf & "   AND IDsedeamm = Chiusura" & NomePc & ".IDsedeamm"
@@ -220,12 +220,13 @@ Partial Friend Class ChiusurPerFineEs
             sql = sql & vbCrLf & " From Partitadoppia P"
             sql = sql & vbCrLf & "   WHERE IdConto = Chiusura" & NomePc & ".IdConto"
             sql = sql & vbCrLf & "   AND IDgruppo = Chiusura" & NomePc & ".IDgruppo"
-            sql = sql & vbCrLf & "   AND IDContatto = Chiusura" & NomePc & ".IDContatto"
+            sql = sql & vbCrLf & "   AND (IDContatto = Chiusura" & NomePc & ".IDContatto OR (IDContatto IS NULL AND Chiusura" & NomePc & ".IDContatto = 0))"
             sql = sql & vbCrLf & "   AND IDValuta = Chiusura" & NomePc & ".IDValuta"
             sql = sql & vbCrLf & "   AND IDsedecompetenza = Chiusura" & NomePc & ".IDsedecompetenza"
             sql = sql & vbCrLf & "   AND IDsedeamm = Chiusura" & NomePc & ".IDsedeamm"
             sql = sql & vbCrLf & "   AND IdProgetto = Chiusura" & NomePc & ".IdProgetto"
             sql = sql & vbCrLf & "   AND IdProgettoRendiconto = Chiusura" & NomePc & ".IdProgettoRendiconto"
+            sql = sql & vbCrLf & "   AND Badge IS NULL"
             sql = sql & vbCrLf & " AND NOT EXISTS (Select Numerotransazione from partitadoppia B"
             sql = sql & vbCrLf & "                   Where Numerotransazione = P.Numerotransazione"
             sql = sql & vbCrLf & "                   and IdSede = P.IdSede"
@@ -235,19 +236,21 @@ Partial Friend Class ChiusurPerFineEs
             sql = sql & vbCrLf & " AND DataTransazione between " & StringaData(DataInizio.Text) & " AND " & StringaData(DataFine.Text)
 
             sql = sql & vbCrLf & " )"
-            sql = sql & vbCrLf & "  WHERE NOT badge IS NULL"
+            sql = sql & vbCrLf & "  WHERE badge IS NULL"
+            EseguiSqlComm(sql)
 
             sql = "update  " & NomeTabellaGv & " set EuroDepositi = "
             sql = sql & vbCrLf & " (SELECT  SUM(P.EuroDepositi - P.EuroPrelievi) AS [Saldo] "
             sql = sql & vbCrLf & " From Partitadoppia P"
             sql = sql & vbCrLf & "   WHERE IdConto = Chiusura" & NomePc & ".IdConto"
             sql = sql & vbCrLf & "   AND IDgruppo = Chiusura" & NomePc & ".IDgruppo"
-            sql = sql & vbCrLf & "   AND IDContatto = Chiusura" & NomePc & ".IDContatto"
+            sql = sql & vbCrLf & "   AND (IDContatto = Chiusura" & NomePc & ".IDContatto OR (IDContatto IS NULL AND Chiusura" & NomePc & ".IDContatto = 0))"
             sql = sql & vbCrLf & "   AND IDValuta = Chiusura" & NomePc & ".IDValuta"
             sql = sql & vbCrLf & "   AND IDsedecompetenza = Chiusura" & NomePc & ".IDsedecompetenza"
             sql = sql & vbCrLf & "   AND IDsedeamm = Chiusura" & NomePc & ".IDsedeamm"
             sql = sql & vbCrLf & "   AND IdProgetto = Chiusura" & NomePc & ".IdProgetto"
             sql = sql & vbCrLf & "   AND IdProgettoRendiconto = Chiusura" & NomePc & ".IdProgettoRendiconto"
+            sql = sql & vbCrLf & "   AND Badge IS NULL"
 
             sql = sql & vbCrLf & " AND NOT EXISTS (Select Numerotransazione from partitadoppia B"
             sql = sql & vbCrLf & "                   Where Numerotransazione = P.Numerotransazione"
@@ -258,7 +261,8 @@ Partial Friend Class ChiusurPerFineEs
             sql = sql & vbCrLf & " AND DataTransazione between " & StringaData(DataInizio.Text) & " AND " & StringaData(DataFine.Text)
 
             sql = sql & vbCrLf & " )"
-            sql = sql & vbCrLf & "  WHERE NOT badge IS NULL"
+            sql = sql & vbCrLf & "  WHERE badge IS NULL"
+            EseguiSqlComm(sql)
         End If
         ' A correlated SUM with no matching lines yields NULL. It is set to 0 so that the all-zero
         ' delete and the sign split can see it.
