@@ -209,6 +209,7 @@ Partial Friend Class ChiusurPerFineEs
 
         C_ValutaReport = F_ValutaReport(C_Progetto)
         Dim V_Date As Date
+        If IsDate(DataFine.Text) = False Then Exit Sub
         V_Date = DataFine.Text
         If C_ValutaReport = 1001 Or V_vellalor = False Then
             C_tassoOrGV = 0
