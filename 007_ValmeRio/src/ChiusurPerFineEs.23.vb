@@ -191,13 +191,17 @@ Partial Friend Class ChiusurPerFineEs
         Call P_AggiornaLoco(iii, Identificasede.Id_SedeGlobale)
 
         Exit Sub
-' Each failing statement shows its message and execution resumes at the next statement, so one bad
-' field does not stop the second line, the Close or P_AggiornaLoco.
+' A failing statement shows its message and ends the method, so no line is saved after a failed
+' one; the unsaved line is dropped and rrcd4 is closed, as at the end of the method.
 salta:
 
 
         MsgBox(Err.Description)
-        Resume Next
+        If rrcd4.State = ADODB.ObjectStateEnum.adStateOpen Then
+            If rrcd4.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
+            rrcd4.Close()
+        End If
+        Exit Sub
 
     End Sub
     ''' <summary>
@@ -217,6 +221,7 @@ salta:
             Exit Sub
 
         End If
+        If e.RowIndex < 0 Then Exit Sub
         nome_colonna = DataGridC_Trasf.Columns(e.ColumnIndex).Name
 
         Select Case LCase(nome_colonna)
