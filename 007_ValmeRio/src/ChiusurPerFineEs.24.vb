@@ -216,7 +216,7 @@ Errore_:     ' si verifica un errore
 
         ' Spunta is taken from the C_Trasf table, so CaricaChiusureNewC_Trasf must have rebuilt it
         ' first. That table has one row per project, so the subquery yields at most one value.
-        sql = "Update " & NomeTabellaDareC_Trasf & " Set Spunta= " & "(Select Spunta FROM " & NomeTabellaC_Trasf & " B where IdProgetto =" & NomeTabellaDareC_Trasf & ".IdProgetto)"
+        sql = "Update " & NomeTabellaDareC_Trasf & " Set Spunta= " & "ISNULL((Select Spunta FROM " & NomeTabellaC_Trasf & " B where IdProgetto =" & NomeTabellaDareC_Trasf & ".IdProgetto), 0)"
         cn.Execute(sql)
 
         ' Rows are kept if either the currency or the euro amount is non-zero.
