@@ -40,11 +40,12 @@ Partial Class ChiusurPerFineEs
             ' This leaves out currency 1001 and sums both the euro columns (Importo) and the
             ' currency columns (ImportoV). The first pair below uses both. The second pair uses
             ' only the euro total.
-            sql = "Select sum(Eurodepositi-europrelievi) As Importo,sum(importodepositi-importoprelievi) As ImportoV"
+            sql = "Select IdValuta,sum(Eurodepositi-europrelievi) As Importo,sum(importodepositi-importoprelievi) As ImportoV"
             sql = sql & vbCrLf & " from partitadoppia"
             sql = sql & vbCrLf & " where (idconto = " & F_ContoInvii() & ") And Not idValuta = 1001"
             sql = sql & vbCrLf & " And  idprogettorendiconto  = " & DataGridC_Trasf.Rows(DataGridC_Trasf.CurrentRow.Index).Cells.Item("idprogetto").Value
             sql = sql & vbCrLf & " And datatransazione < " & MinoreStringaData(CDate(DataFine.Text))
+            sql = sql & vbCrLf & " group by IdValuta"
             rrcd1.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
             ' Each row read here writes two balanced pairs, four rows in all. Every pair is
             ' followed by P_AggiornaLoco.
@@ -102,9 +103,8 @@ Partial Class ChiusurPerFineEs
                 '----------
                 rrcd4.Fields("idconto").Value = F_ContoInvii()
                 rrcd4.Fields("IdGruppo").Value = Conto_Collegato(rrcd4.Fields("idconto").Value)
-                ' Once this has run, every later runtime error in this procedure is skipped and
-                ' execution goes on, including errors from Update, Open and the following loop
-                ' passes.
+                ' From here until the On Error GoTo 0 before Update, runtime errors from the field
+                ' writes are skipped and execution goes on.
                 On Error Resume Next
                 rrcd4.Fields("DValuta").Value = 0
                 rrcd4.Fields("AValuta").Value = 0
@@ -122,6 +122,7 @@ Partial Class ChiusurPerFineEs
                 ' Both rows of a pair are written with the same iii, taken from the single
                 ' AggiornaProgressivoPrimaNotaserie call before them. A new number is drawn only
                 ' before the next pair.
+                On Error GoTo 0
                 rrcd4.Update()
                 '-------------------------
                 rrcd4.AddNew()
@@ -181,6 +182,7 @@ Partial Class ChiusurPerFineEs
                 rrcd4.Fields("AvereRendiconto").Value = 0
                 ' Both rows of the pair are saved before the recordset is closed and
                 ' P_AggiornaLoco is called with the same iii.
+                On Error GoTo 0
                 rrcd4.Update()
 
                 '-----------
@@ -255,6 +257,7 @@ Partial Class ChiusurPerFineEs
                 rrcd4.Fields("AValuta").Value = rrcd4.Fields("importoprelievi").Value * 0
                 rrcd4.Fields("Darerendiconto").Value = 0
                 rrcd4.Fields("AvereRendiconto").Value = 0
+                On Error GoTo 0
                 rrcd4.Update()
                 '-------------------------
                 rrcd4.AddNew()
@@ -308,6 +311,7 @@ Partial Class ChiusurPerFineEs
                 rrcd4.Fields("AValuta").Value = rrcd4.Fields("importoprelievi").Value * 0
                 rrcd4.Fields("Darerendiconto").Value = 0
                 rrcd4.Fields("AvereRendiconto").Value = 0
+                On Error GoTo 0
                 rrcd4.Update()
                 '-----------
                 rrcd4.Close()
@@ -315,9 +319,6 @@ Partial Class ChiusurPerFineEs
                 P_AggiornaLoco(iii, Id_SedeGlobale)
 
                 '-----------
-                sql = "Select * from partitadoppia where idtransazione =0"
-                ' The recordset is reopened for appending before rrcd1 moves to the next row.
-                rrcd4.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
                 '-----
                 rrcd1.MoveNext()
             End While
@@ -370,10 +371,10 @@ Partial Class ChiusurPerFineEs
             rrcd4.Fields("eurodepositi").Value = 0
             rrcd4.Fields("importodepositi").Value = 0
             rrcd4.Fields("importoprelievi").Value = 0
-            ' This debits F_ContoTransfersDaLoco with its own balance. If the balance is negative,
-            ' for example -80, the normalisation turns it into europrelievi 80.
-            rrcd4.Fields("eurodepositi").Value = EuroInviatiC_Trasf
-            rrcd4.Fields("europrelievi").Value = 0
+            ' This credits F_ContoTransfersDaLoco with its own balance. If the balance is negative,
+            ' for example -80, the normalisation turns it into eurodepositi 80.
+            rrcd4.Fields("eurodepositi").Value = 0
+            rrcd4.Fields("europrelievi").Value = EuroInviatiC_Trasf
             If rrcd4.Fields("europrelievi").Value < 0 Then
                 rrcd4.Fields("eurodepositi").Value = rrcd4.Fields("europrelievi").Value * -1
                 rrcd4.Fields("europrelievi").Value = 0
@@ -407,6 +408,7 @@ Partial Class ChiusurPerFineEs
             rrcd4.Fields("AValuta").Value = rrcd4.Fields("importoprelievi").Value * 0
             rrcd4.Fields("Darerendiconto").Value = 0
             rrcd4.Fields("AvereRendiconto").Value = 0
+            On Error GoTo 0
             rrcd4.Update()
             '-----------------------------------
             '--------------
@@ -434,8 +436,8 @@ Partial Class ChiusurPerFineEs
             rrcd4.Fields("eurodepositi").Value = 0
             rrcd4.Fields("europrelievi").Value = 0
             ' The contra row carries the same balance on the opposite side. A balance of 80 gives
-            ' europrelievi 80 here, and -80 gives eurodepositi 80.
-            rrcd4.Fields("europrelievi").Value = EuroInviatiC_Trasf
+            ' eurodepositi 80 here, and -80 gives europrelievi 80.
+            rrcd4.Fields("eurodepositi").Value = EuroInviatiC_Trasf
             If rrcd4.Fields("europrelievi").Value < 0 Then
                 rrcd4.Fields("eurodepositi").Value = rrcd4.Fields("europrelievi").Value * -1
                 rrcd4.Fields("europrelievi").Value = 0
@@ -452,7 +454,7 @@ Partial Class ChiusurPerFineEs
                 rrcd4.Fields("importoprelievi").Value = rrcd4.Fields("importodepositi").Value * -1
                 rrcd4.Fields("importodepositi").Value = 0
             End If
-            ' This credit goes to F_ContoInvii, the same account the first part cleared of its
+            ' This debit goes to F_ContoInvii, the same account the first part cleared of its
             ' foreign-currency balance.
             rrcd4.Fields("idconto").Value = F_ContoInvii()
             rrcd4.Fields("IdGruppo").Value = Conto_Collegato(rrcd4.Fields("idconto").Value)
@@ -468,6 +470,7 @@ Partial Class ChiusurPerFineEs
             rrcd4.Fields("AValuta").Value = rrcd4.Fields("importoprelievi").Value * 0
             rrcd4.Fields("Darerendiconto").Value = 0
             rrcd4.Fields("AvereRendiconto").Value = 0
+            On Error GoTo 0
             rrcd4.Update()
             '-----------
             '-----------
