@@ -267,7 +267,7 @@ Partial Friend Class ChiusurPerFineEs
             Me.DataGridCPO.Columns(i).ReadOnly = False
         Next
 
-        For i = 10 To DataGrid1.Columns.Count - 1
+        For i = 10 To DataGridCPO.Columns.Count - 1
             Me.DataGridCPO.Columns(i).ReadOnly = True
         Next
 
