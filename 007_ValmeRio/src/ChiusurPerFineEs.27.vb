@@ -15,7 +15,7 @@ Partial Friend Class ChiusurPerFineEs
 
 		If IsNt(DescrizioneCPO.Text) Then DescrizioneCPO.Focus() : Exit Sub
 		If IsNt(DataTransazione.Text) Then DataTransazione.Focus() : Errore = True : MsgBox(S_SelProj) : Exit Sub
-		If IsNt(DataTransazione.Text) Then DataTransazione.Focus() : Errore = True : MsgBox(S_SelProj) : Exit Sub
+		If Not IsDate(DataTransazione.Text) Then DataTransazione.Focus() : Errore = True : MsgBox(S_WrongDate) : Exit Sub
 		If IsNt(DataFine.Text) Or Not IsDate(DataFine.Text) Then
 			Errore = True
 			MsgBox(S_WrongDate)
@@ -23,7 +23,7 @@ Partial Friend Class ChiusurPerFineEs
 			Exit Sub
 		End If
 
-		Dim CorrettoCPO As Boolean = ControllaDate(CDate(DataTransazione.Text), CDate(DataTransazione.Text), 0, 0)
+		Dim CorrettoCPO As Boolean = ControllaDate(CDate(DataTransazione.Text), CDate(DataFine.Text), 0, 0)
 		If Not CorrettoCPO Then Errore = True : DataFine.Focus() : Exit Sub
 
 		' Stops without a message when project 10000001 has no office selected.
@@ -57,15 +57,17 @@ Partial Friend Class ChiusurPerFineEs
 		End If
 
 		Do Until rrcd0.EOF ' For each record
-			' From here on, a failing statement moves on to the next one. A bad row is not
-			' reported and does not stop the loop.
+			' From here on, a failing statement moves on to the next one. A row whose balances
+			' cannot be read is reported and not posted; the loop goes on.
 			On Error Resume Next
+			Err.Clear()
 
 			' Balances are withdrawals minus deposits. For example, 150 withdrawn and 200
 			' deposited give -50.
 			Importo = rrcd0("ImportoPrelievi").Value - rrcd0("ImportoDepositi").Value
 			Euro = rrcd0("EuroPrelievi").Value - rrcd0("EuroDepositi").Value
 			DValuta = rrcd0("AValuta").Value - rrcd0("DValuta").Value
+			If Err.Number <> 0 Then Errore = True : MsgBox(Err.Description) : Err.Clear() : Euro = 0
 
 			' Reset per row, so the count box shows the last row's count, not a total.
 			nr_recordCPO = 0
