@@ -20,13 +20,13 @@ Partial Friend Class ChiusurPerFineEs
                     ' from the original-currency column that pairs with the selected euro column.
                     Dim d_Euro As Double = CDbl(Me.DataGridCPO.Rows(PosDgvCPO1).Cells("Importodepositi").Value)
                     Dim Prima As String = CStr(Me.DataGridCPO.Rows(PosDgvCPO1).Cells("descrizione").Value)
-                    If Not IsNt(d_Euro) And Not d_Euro Like "euro" Then
+                    If Not IsNt(d_Euro) And Not LCase(Prima) Like "euro" Then
                         Me.TextBox1CPO.Text = CambioUIC(Prima, d_Euro, Me.DataFine.Text)
                     End If
                 Case "europrelievi"
                     Dim d_Euro As Double = CDbl(Me.DataGridCPO.Rows(PosDgvCPO1).Cells("importoprelievi").Value)
                     Dim Prima As String = CStr(Me.DataGridCPO.Rows(PosDgvCPO1).Cells("descrizione").Value)
-                    If Not IsNt(d_Euro) And Not d_Euro Like "euro" Then
+                    If Not IsNt(d_Euro) And Not LCase(Prima) Like "euro" Then
                         Me.TextBox1CPO.Text = CambioUIC(Prima, d_Euro, Me.DataFine.Text)
                     End If
             End Select
@@ -36,13 +36,13 @@ Partial Friend Class ChiusurPerFineEs
                 Case "eurodepositi"
                     Dim d_Euro As Double = CDbl(Me.DataGridCPO.Rows(PosDgvCPO1).Cells("Importodepositi").Value)
                     Dim Prima As String = CStr(Me.DataGridCPO.Rows(PosDgvCPO1).Cells("descrizione").Value)
-                    If Not IsNt(d_Euro) And Not d_Euro Like "euro" Then
+                    If Not IsNt(d_Euro) And Not LCase(Prima) Like "euro" Then
                         Me.TextBox1CPO.Text = Cambio(Prima, d_Euro, Me.DataFine.Text)
                     End If
                 Case "europrelievi"
                     Dim d_Euro As Double = CDbl(Me.DataGridCPO.Rows(PosDgvCPO1).Cells("importoprelievi").Value)
                     Dim Prima As String = CStr(Me.DataGridCPO.Rows(PosDgvCPO1).Cells("descrizione").Value)
-                    If Not IsNt(d_Euro) And Not d_Euro Like "euro" Then
+                    If Not IsNt(d_Euro) And Not LCase(Prima) Like "euro" Then
                         Me.TextBox1CPO.Text = Cambio(Prima, d_Euro, Me.DataFine.Text)
                     End If
             End Select
@@ -79,8 +79,8 @@ Partial Friend Class ChiusurPerFineEs
             Exit Sub
         End If
 
-        ' From here on, a failing statement is skipped and the next one runs.
-        On Error Resume Next
+        ' From here on, a failing statement stops the load and reports the error.
+        On Error GoTo ErrCaricaCPO
         Me.Cursor = Cursors.WaitCursor
 
         Dim e As Date
@@ -243,6 +243,11 @@ Partial Friend Class ChiusurPerFineEs
         End With
         Me.Cursor = Cursors.Default
         RidimensionaCPO()
+        Exit Sub
+ErrCaricaCPO:
+        If rrcd1.State = ObjectStateEnum.adStateOpen Then rrcd1.Close()
+        Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
     End Sub
 
 
