@@ -208,6 +208,8 @@ Partial Class ChiusurPerFineEs
             .Open("select sum(Eurodepositi) as dare, sum(europrelievi) as avere from " & NomeTabellaCPO, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
             If Not .EOF Then
+                If Not IsNt(.Fields("dare").Value) Then TDareCPO.Text = FormatNumber(.Fields("dare").Value, 2)
+                If Not IsNt(.Fields("avere").Value) Then TAvereCPO.Text = FormatNumber(.Fields("avere").Value, 2)
                 If Not IsNt(.Fields("dare").Value) Then BalanceCPO.Text = FormatNumber(.Fields("dare").Value, 2)
                 ' Balance = euro deposits − euro withdrawals, read back from the formatted text.
                 ' Dare 1200 and avere 950 show 250.00.
