@@ -214,6 +214,7 @@ continua_a:
                 ' BilancioDataInChiusura is used as a single row keyed Id = 1. The row is inserted
                 ' on first save and overwritten after that.
                 Dim rs As New ADODB.Recordset
+                Dim salvato As Boolean = False
                 On Error Resume Next
                 sql = " SELECT DataFine From BilancioDataInChiusura Where Id = 1 "
                 If OpenRSet(rs, sql, cn, True) Then
@@ -221,9 +222,18 @@ continua_a:
                         rs.AddNew()
                         rs.Fields("id").Value = 1
                     End If
+                    ' The select has no Id column, so the line above fails and is skipped; the new row
+                    ' takes Id 1 from the column's default. Only the steps below tell whether it saved.
+                    Err.Clear()
                     rs.Fields("DataFine").Value = DataChiusuraBilancio.Text
                     rs.Update()
+                    salvato = (Err.Number = 0)
                     rs.Close()
+                End If
+                If Not salvato Then
+                    MsgBox("BilancioDataInChiusura: " & Err.Description)
+                    DataChiusuraBilancio.Focus()
+                    Exit Sub
                 End If
                 Id_DataChiusuraEsercizio = DataChiusuraBilancio.Text
                 'mando il cursore alla casella del codice
