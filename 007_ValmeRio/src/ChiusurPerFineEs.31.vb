@@ -15,8 +15,8 @@ Partial Friend Class ChiusurPerFineEs
         Dim s As String = DataGridCPO.Columns(i).Name
 
         If LCase(s) = "eurodepositi" Then
-            Dim impoDare As Double = DataGridCPO.Rows(C_rig).Cells("Importodepositi").Value
-            Dim descr1 As String = DataGridCPO.Rows(C_rig).Cells("descrizione").Value
+            Dim impoDare As Double = DataGridCPO.Rows(e.RowIndex).Cells("Importodepositi").Value
+            Dim descr1 As String = DataGridCPO.Rows(e.RowIndex).Cells("descrizione").Value
             If Not IsNt(impoDare) And Not impoDare Like "euro" Then
                 ' The converted value is written to the euro cell, using the description, the
                 ' amount and the date in DataFine.
@@ -24,8 +24,8 @@ Partial Friend Class ChiusurPerFineEs
             End If
         Else
             If LCase(s) = "europrelievi" Then
-                Dim impoAvere As Double = DataGridCPO.Rows(C_rig).Cells("importoprelievi").Value
-                Dim descr1 As String = DataGridCPO.Rows(C_rig).Cells("descrizione").Value
+                Dim impoAvere As Double = DataGridCPO.Rows(e.RowIndex).Cells("importoprelievi").Value
+                Dim descr1 As String = DataGridCPO.Rows(e.RowIndex).Cells("descrizione").Value
                 If Not IsNt(impoAvere) And Not impoAvere Like "euro" Then
                     DataGridCPO.Rows(PosDgvCPO1).Cells("Europrelievi").Value = CambioUIC(descr1, impoAvere, DataFine.Text)
                 End If
