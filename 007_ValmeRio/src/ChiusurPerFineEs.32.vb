@@ -36,9 +36,9 @@ Partial Friend Class ChiusurPerFineEs
             Case NomeColonna Like "ImportoDepositi", NomeColonna Like "ImportoPrelievi", NomeColonna Like "EuroDepositi", NomeColonna Like "EuroPrelievi"
 
             Case Else
-                ' For any other column, the value captured on CellEnter is put into the NomeCella
-                ' cell and nothing is written to the database.
-                DataGridCPO.Rows(PosDgvCPO1).Cells("NomeCella").Value = SalvaValoreCPO
+                ' For any other column, the value captured on CellEnter is put back into the cell
+                ' recorded on CellEnter and nothing is written to the database.
+                DataGridCPO.Rows(PosDgvCPO1).Cells(NomeCellaCPO).Value = SalvaValoreCPO
 
 
                 Exit Sub
@@ -69,8 +69,8 @@ Partial Friend Class ChiusurPerFineEs
 
         MiaStringa = DataGridCPO.Rows(PosDgvCPO1).Cells(NomeColonna).Value
 
-        ' From here on, errors jump to L0, which resumes at the statement after the one that
-        ' failed.
+        ' From here on, errors jump to L0, which reports the error and leaves without going on
+        ' with the save.
         On Error GoTo L0
         If IsNumeric(MiaStringa) Then
 
@@ -85,6 +85,7 @@ Partial Friend Class ChiusurPerFineEs
         If NomeColonna Like "ImportoDepositi" Or NomeColonna Like "ImportoPrelievi" Or NomeColonna Like "EuroDepositi" Or NomeColonna Like "EuroPrelievi" Then
             Dim ConvertoDouble As Double
             ' The text is converted using the current culture's decimal separator.
+            If Not IsNumeric(MiaStringa) Then Err.Raise(13)
             ConvertoDouble = MiaStringa
 
 
@@ -123,7 +124,13 @@ Partial Friend Class ChiusurPerFineEs
 
         Exit Sub
 L0:
-        Resume Next
+        MsgBox(Err.Description)
+        If Not rss Is Nothing Then
+            If rss.State = ADODB.ObjectStateEnum.adStateOpen Then
+                If rss.EditMode <> ADODB.EditModeEnum.adEditNone Then rss.CancelUpdate()
+                rss.Close()
+            End If
+        End If
 
     End Sub
 
@@ -237,8 +244,8 @@ L0:
         sql = sql & vbNewLine & " , IdContoPr"
 
         If IsNt(C_Progetto) = False Then Id_Progetto = C_Progetto
-        ' Taken from row PosDgvCPr_Cr, not from the clicked row.
-        If IsNt(DataGridCPO.Rows(PosDgvCPr_Cr).Cells("IdSedeCompetenza").Value) = False Then Id_SedeCompetenza = DataGridCPO.Rows(PosDgvCPr_Cr).Cells("IdSedeCompetenza").Value
+        ' Taken from the clicked row.
+        If IsNt(DataGridCPO.Rows(PosDgvCPO1).Cells("IdSedeCompetenza").Value) = False Then Id_SedeCompetenza = DataGridCPO.Rows(PosDgvCPO1).Cells("IdSedeCompetenza").Value
 
         Me.Cursor = Cursors.AppStarting
 
