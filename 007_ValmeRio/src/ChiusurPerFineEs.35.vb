@@ -137,7 +137,7 @@ Partial Class ChiusurPerFineEs
             Exit Sub
         End If
         If IsNt(DescrizioneCF.Text) Then
-            DescrizioneCCG.Focus()
+            DescrizioneCF.Focus()
             Exit Sub
         End If
         If IsNt(DataTransazione.Text) Then
@@ -158,7 +158,7 @@ Partial Class ChiusurPerFineEs
             Exit Sub
         End If
         Dim D_Inizio As Date = DataTransazione.Text
-        Dim D_Fine As Date = DataTransazione.Text
+        Dim D_Fine As Date = DataFine.Text
         Dim inizio_mese As Double = 0
         Dim Fine_mese As Double = 0
         If Not ControllaDate(D_Inizio, D_Fine, inizio_mese, Fine_mese) Then
@@ -201,6 +201,7 @@ Partial Class ChiusurPerFineEs
         InizioCf = 0
         Do While Not rrcd0.EOF ' sposta tutto a sbagliati
             On Error Resume Next
+            Err.Clear()
             ImportoCF = CDbl(rrcd0.Fields("importoprelievi").Value - rrcd0.Fields("importodepositi").Value)
             EuroCF = CDbl(rrcd0.Fields("Europrelievi").Value - rrcd0.Fields("Eurodepositi").Value)
             ImpReportCF = CDbl(rrcd0.Fields("AvereRendiconto").Value - rrcd0.Fields("Darerendiconto").Value)
@@ -231,9 +232,9 @@ Partial Class ChiusurPerFineEs
                 PP_CCG = 0
             End If
             ProgressBar1.Value = CInt(PP_CCG)
-            ' Each visited row is deleted from the work table, so a second run does not post it
-            ' again.
-            rrcd0.Delete()
+            ' Each row handled without error is deleted from the work table, so a second run does
+            ' not post it again.
+            If Err.Number = 0 Then rrcd0.Delete()
             rrcd0.MoveNext()
         Loop
         MsgBox("Numeri di registrazione da " & CStr(InizioCf) & " a " & CStr(FineCf))
@@ -314,6 +315,7 @@ Partial Class ChiusurPerFineEs
         Id_conto = 0 : Id_gruppoMastro = 0 : Id_Fornitore = 0 : N_Badge = "" : Id_Progetto = 0
         Id_SedeAmm = 0 : Id_SedeCompetenza = 0 : Id_Valuta = 0
         If Not IsNt(DataGridCheckF.Rows(DataGridCheckF.CurrentRow.Index).Cells("IdSedeAmm").Value) Then
+            Id_SedeAmm = CDbl(DataGridCheckF.Rows(DataGridCheckF.CurrentRow.Index).Cells("IdSedeAmm").Value)
         End If
         If Not IsNt(DataGridCheckF.Rows(DataGridCheckF.CurrentRow.Index).Cells("IdSedeCompetenza").Value) Then
             Id_SedeCompetenza = CDbl(DataGridCheckF.Rows(DataGridCheckF.CurrentRow.Index).Cells("IdSedeCompetenza").Value)
