@@ -384,7 +384,8 @@ Partial Friend Class ChiusurPerFineEs
         Exit Sub
 ChiudiMaleERR1:
         MsgBox(Err.Description)
-        Resume Next
+        Me.Cursor = Cursors.Default
+        Exit Sub
     End Sub
 
 
