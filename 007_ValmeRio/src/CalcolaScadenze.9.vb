@@ -74,7 +74,7 @@ Partial Module CalcolaScadenze
         NrRate = f
         If f <= 0 Then f = 1
         ' Giorno to Giorno3 and mese1 to mese3 are module-level. When IDDecorrenza is empty
-        ' they are not reset and keep the values of the previous call.
+        ' they are set to 0.
         If Not IsNothing.IsNt(rrcd7.Fields("IDDecorrenza").Value) Then
             sqlDecorrenza = "select * from CondizioniPagamentoDecorrenza where iddecorrenza = " & rrcd7.Fields("IDDecorrenza").Value
             rs6.Open(sqlDecorrenza, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
@@ -96,6 +96,14 @@ Partial Module CalcolaScadenze
                 Giorno3 = 0
             End If
             rs6.Close()
+        Else
+            mese1 = 0
+            mese2 = 0
+            mese3 = 0
+            Giorno = 0
+            Giorno1 = 0
+            Giorno2 = 0
+            Giorno3 = 0
         End If
 
         Dim addMesi As Short
@@ -333,8 +341,8 @@ Partial Module CalcolaScadenze
 
 
             ' DateSerial(anno, m + 1, 0) is the last day of month m. Day 29 in February
-            ' becomes 28 or 29. Day 30 becomes 31 in 31-day months and stays 30 elsewhere. Day
-            ' 31 always becomes the month end.
+            ' becomes 28 or 29. Day 30 becomes 31 in 31-day months, the month end in February,
+            ' and stays 30 elsewhere. Day 31 always becomes the month end.
             Select Case addGiorni
                 Case Is < 29
                     dataArrivo = DateSerial(anno, addMesi, addGiorni)
@@ -347,6 +355,8 @@ Partial Module CalcolaScadenze
                 Case 30
                     Select Case addMesi
                         Case 1
+                            dataArrivo = DateSerial(anno, addMesi + 1, 0)
+                        Case 2
                             dataArrivo = DateSerial(anno, addMesi + 1, 0)
                         Case 3
                             dataArrivo = DateSerial(anno, addMesi + 1, 0)
