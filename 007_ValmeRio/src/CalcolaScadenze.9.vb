@@ -157,10 +157,11 @@ Partial Module CalcolaScadenze
             If Decine <> 0 Then
 
                 ' Integer division gives whole 30-day months. For example, 95 days gives mese
-                ' 3 and Giorni 5. When Decine is 0, mese keeps its earlier value, which is 0
-                ' on the first pass.
+                ' 3 and Giorni 5. When Decine is 0, mese is 0.
                 mese = CShort(12 * Decine \ 360) ' trova i mesi esatti
 
+            Else
+                mese = 0
             End If
 
             Giorni = (Decine - mese * 30)
