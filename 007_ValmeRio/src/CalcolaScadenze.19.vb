@@ -67,6 +67,14 @@ Partial Module CalcolaScadenze
                 Giorno3 = 0
             End If
             rrccDecorrenza.Close()
+        Else
+            mese1 = 0
+            mese2 = 0
+            mese3 = 0
+            Giorno = 0
+            Giorno1 = 0
+            Giorno2 = 0
+            Giorno3 = 0
         End If
         'FINE controllo decorrenza
 
@@ -313,6 +321,8 @@ salta:
             Case 30
                 Select Case mesi
                     Case 1
+                        VarData2 = DateSerial(anni, mesi + 1, 0)
+                    Case 2
                         VarData2 = DateSerial(anni, mesi + 1, 0)
                     Case 3
                         VarData2 = DateSerial(anni, mesi + 1, 0)
