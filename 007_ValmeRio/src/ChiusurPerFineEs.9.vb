@@ -207,8 +207,7 @@ L0:
         If F_UsaBadge(0) Then
             sql = sql & ", badge "
         End If
-        ' From here an error shows its number and text, saves the SQL text, and runs the INSERT
-        ' again at L1.
+        ' From here an error shows its number and text, saves the SQL text, and leaves.
         On Error GoTo L5
 L1:
         cn.Execute(sql)
@@ -319,7 +318,7 @@ L5:
         MsgBox(Err.Number & " " & Err.Description)
         SalvaInTxtComando(sql)
         Err.Clear()
-        Resume L1
+        Exit Sub
 L6:
         Err.Clear()
         Resume L0
