@@ -188,8 +188,7 @@ Private Sub SCambioA_KeyUp(ByVal eventSender As System.Object, ByVal eventArgs A
 	End Sub
 	
 	''' <summary>
-	''' Each update has its own error handler. It shows the error and resumes at the label of the
-	''' failing section, so that section runs again from its first statement.
+	''' Each update has its own error handler. It shows the error and leaves.
 	''' </summary>
 	Private Sub AggiornaValoriDC()
 Inizio: 
@@ -247,19 +246,19 @@ InizioC:
 Salta: 
 		MsgBox(Err.Number & " " & Err.Description)
 		Err.Clear()
-		Resume Inizio
+		Exit Sub
 SaltaA: 
 		MsgBox(Err.Number & " " & Err.Description)
 		Err.Clear()
-		Resume InizioA
+		Exit Sub
 SaltaB: 
 		MsgBox(Err.Number & " " & Err.Description)
 		Err.Clear()
-		Resume InizioB
+		Exit Sub
 SaltaC: 
 		MsgBox(Err.Number & " " & Err.Description)
 		Err.Clear()
-		Resume InizioC
+		Exit Sub
 	End Sub
 	''' <summary>
 	''' Lists the currencies in the work table that have no rate row dated on the period end.
