@@ -529,13 +529,12 @@ EseguiInsert:
 		Exit Sub
 
 
-' From here on, any error shows its number and text and jumps back to EseguiInsert, so the insert
-' and every later step run again.
+' From here on, any error shows its number and text and leaves.
 ErrExit:
 
 		MsgBox(CStr(Err.Number) & " " & Err.Description)
 		Err.Clear()
-		Resume EseguiInsert
+		Exit Sub
 
 ' An error while the statement is being built is logged with the SQL text, and the build restarts
 ' from ControllaImplicites.
