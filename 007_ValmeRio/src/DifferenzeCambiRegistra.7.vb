@@ -50,21 +50,20 @@ Inizio3:
 errori:
         MsgBox(Err.Number & " " & Err.Description)
         Err.Clear()
-        ' Each handler shows the error and resumes at its own label. The failed block runs again,
-        ' and blocks before that label are not repeated.
-        Resume Inizio
+        ' Each handler shows the error and leaves.
+        Exit Sub
 errori1:
         MsgBox(Err.Number & " " & Err.Description)
         Err.Clear()
-        Resume Inizio1
+        Exit Sub
 errori2:
         MsgBox(Err.Number & " " & Err.Description)
         Err.Clear()
-        Resume Inizio2
+        Exit Sub
 errori3:
         MsgBox(Err.Number & " " & Err.Description)
         Err.Clear()
-        Resume Inizio3
+        Exit Sub
     End Sub
     Private Sub DCRidimensiona()
         On Error Resume Next
