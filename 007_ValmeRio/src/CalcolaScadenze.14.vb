@@ -436,12 +436,11 @@ Partial Module CalcolaScadenze
                 !IdData = DataFat
                 !DataPagamento = DataPag
                 !ImportoPagamento = ipgval
-                !ImportoPagato = ipgval
+                !ImportoPagato = 0
                 !ImportoPagamentoVal = IPGNval
-                !ImportoPagatoVal = IPGNval
-                ' Writes instalment 1 back before AddNew is used. ImportoPagato and
-                ' ImportoPagatoVal are set to the instalment amounts, not to amounts actually
-                ' paid.
+                !ImportoPagatoVal = 0
+                ' Writes instalment 1 back before AddNew is used. Each instalment starts with
+                ' nothing paid, so payments can settle it.
                 .Update()
                 For i = 2 To NrRate
 
@@ -471,8 +470,8 @@ Partial Module CalcolaScadenze
                     !IdValuta = C_Valuta
                     !ImportoPagamentoVal = IPGNval
                     !TassoC = TassoCambio
-                    !ImportoPagato = ipgval
-                    !ImportoPagatoVal = IPGNval
+                    !ImportoPagato = 0
+                    !ImportoPagatoVal = 0
 
                     !idFornitore = C_Contatto
                     !IDPagamento = PagamentoIniziale
