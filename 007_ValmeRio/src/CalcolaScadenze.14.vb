@@ -399,6 +399,11 @@ Partial Module CalcolaScadenze
             .Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
             Do Until .EOF
+                ' Rows added below come after the others in the recordset and are not split again.
+                If !RataNr > 1 Then
+                    .MoveNext()
+                    Continue Do
+                End If
 
                 C_Contatto = !idFornitore
                 DataFat = !IdData
@@ -442,6 +447,7 @@ Partial Module CalcolaScadenze
                 ' Writes instalment 1 back before AddNew is used. Each instalment starts with
                 ' nothing paid, so payments can settle it.
                 .Update()
+                Dim Segno As Integer = .AbsolutePosition
                 For i = 2 To NrRate
 
 
@@ -489,6 +495,8 @@ Partial Module CalcolaScadenze
                     .Update()
 
                 Next i
+                ' AddNew leaves the cursor on the last added row, so it goes back before moving on.
+                .AbsolutePosition = Segno
 
 
                 .MoveNext()
