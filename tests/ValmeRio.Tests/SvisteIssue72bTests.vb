@@ -1,0 +1,60 @@
+Imports Xunit
+
+''' <summary>
+''' Slips of issue 72 in the schedules of the customers' credits and the suppliers' debts
+''' (CalcolaScadenze), rebuilt for one contact as the schedule screens rebuild them.
+''' </summary>
+Public Class SvisteIssue72bTests
+    Inherits Contabilita
+    Implements IClassFixture(Of Azienda)
+
+    Public Sub New(ditta As Azienda)
+        MyBase.New(ditta)
+    End Sub
+
+    ''' <summary>A contact of the ledger mastro (3 customers, 2 suppliers), in the schedules' view
+    ''' CercaStatoBadge, with terms of three instalments at 30, 60 and 90 days, and one posting of
+    ''' 10/03/2024 in KES at rate 2 for each euro amount (a deposit for a customer, a withdrawal for
+    ''' a supplier).</summary>
+    Private Sub Contatto(id As Integer, mastro As Integer, ParamArray importi() As Decimal)
+        Dim db = Ditta.Db
+        Azienda.Sql(db, "update elencosedi set IdStato = 1 where IdSede = 1")
+        Azienda.Sql(db, "insert into conti (IdConto, NomeConto, IdMastro, IdProgetto) values (@p0, @p1, @p2, 10000001)", id, "Conto " & id, mastro)
+        Azienda.Sql(db, "insert into tipoanagrafica (IdTipoAnagrafica, TipoAnagrafe, IDConto) values (@p0, @p1, @p0)", id, "Tipo " & id)
+        Azienda.Sql(db, "insert into CondizioniPagamento (Descrizione, NRrate, Scadenza1, Scadenza2, Scadenza3, IdTipoRimessa) values (@p0, '3', 30, 60, 90, 1)", "Tre rate " & id)
+        Dim termini = Azienda.Sql(db, "select IDPagamento from CondizioniPagamento where Descrizione = @p0", "Tre rate " & id).Rows(0)(0)
+        Azienda.Sql(db, "insert into contatti (IdContatto, NomeSocietà, Badge, IdTipoAnagrafica, idpagamento) values (@p0, @p1, @p2, @p0, @p3)", id, "Contatto " & id, "XX01" & id.ToString("00000"), termini)
+        For n = 0 To importi.Length - 1
+            Dim dare = If(mastro = 3, importi(n), 0D), avere = If(mastro = 3, 0D, importi(n))
+            Azienda.Sql(db, "insert into partitadoppia (NumeroTransazione, IdSede, DataTransazione, DataReport, IDConto, IDContatto, IdProgetto, idprogettorendiconto, IdValuta, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi, idPagamento, Description) values (@p0, 1, @p1, @p1, @p2, @p2, 10000001, 10000001, 1002, @p3 * 2, @p4 * 2, @p3, @p4, @p5, @p6)", id * 10 + n, New Date(2024, 3, 10), id, dare, avere, termini, "Fattura " & n)
+        Next
+    End Sub
+
+    ''' <summary>The instalments of a contact's schedule table, by debt and number, as
+    ''' "amount/paid" or with the currency and rate "amount/paid/currency/rate".</summary>
+    Private Function Rate(tabella As String, id As Integer, valuta As Boolean) As String
+        Dim t = Azienda.Sql(Ditta.Db, "select ImportoPagamento, ImportoPagato, IdValuta, TassoC from " & tabella & " where IdFornitore = @p0 order by IdDebito, RataNr", id)
+        Dim n = Function(v As Object) If(IsDBNull(v), "-", CDec(v).ToString("0.##", Globalization.CultureInfo.InvariantCulture))
+        Return String.Join(" ", t.Rows.Cast(Of DataRow).Select(Function(r) n(r(0)) & "/" & n(r(1)) & If(valuta, "/" & n(r(2)) & "/" & n(r(3)), "")))
+    End Function
+
+    ''' <summary>Two credits of 300 and 100 on three-instalment terms: each is split into three open
+    ''' thirds (the instalments had the full amount, the last a negative one, all already collected,
+    ''' and only the first credit was split).</summary>
+    <Fact>
+    Public Sub OgniCreditoSiDivideInTreRateDaIncassare()
+        Contatto(7001, 3, 300D, 100D)
+        Azienda.ModaliChiuse(Sub() Azienda.Chiama("CalcolaScadenze", "CaricaCreditiScad", 7001.0))
+        Assert.Equal("100/0 100/0 100/0 33.33/0 33.33/0 33.34/0", Rate("ClientiIncassi", 7001, False))
+    End Sub
+
+    ''' <summary>Two debts of 300 and 100 in KES on three-instalment terms: each is split into three
+    ''' open thirds that keep the debt's currency and rate (the added instalments took the amount as
+    ''' currency and rate, all were already paid, and only the first debt was split).</summary>
+    <Fact>
+    Public Sub OgniDebitoSiDivideInTreRateDaPagareNellaSuaValuta()
+        Contatto(7002, 2, 300D, 100D)
+        Azienda.ModaliChiuse(Sub() Azienda.Chiama("CalcolaScadenze", "CaricaDebitiScad", 7002.0))
+        Assert.Equal("100/0/1002/2 100/0/1002/2 100/0/1002/2 33.33/0/1002/2 33.33/0/1002/2 33.34/0/1002/2", Rate("FornitoriPagamenti", 7002, True))
+    End Sub
+End Class
