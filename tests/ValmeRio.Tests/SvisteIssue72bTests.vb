@@ -57,4 +57,23 @@ Public Class SvisteIssue72bTests
         Azienda.ModaliChiuse(Sub() Azienda.Chiama("CalcolaScadenze", "CaricaDebitiScad", 7002.0))
         Assert.Equal("100/0/1002/2 100/0/1002/2 100/0/1002/2 33.33/0/1002/2 33.33/0/1002/2 33.34/0/1002/2", Rate("FornitoriPagamenti", 7002, True))
     End Sub
+
+    ''' <summary>The monthly schedule (Calcola_scadenze_mese, as Avvio_Scadenziario's Command44 runs
+    ''' it) of an empty listed table and then the customers' instalments: the open 250 due in May 2024
+    ''' is in its month (the empty table's recordset stayed open, so no later table was read).</summary>
+    <Fact>
+    Public Sub UnaTabellaVuotaNonFaPerdereLeScadenzeDelleAltre()
+        Dim db = Ditta.Db
+        For Each tabella In {"ElencoFilesScadenze", "contatorePd", "DatiGenerali", "AltriPagamenti", "ClientiIncassi"}
+            Azienda.Sql(db, "delete from " & tabella)
+        Next
+        Azienda.Sql(db, "insert into contatorePd (Id, IdDate) values (1, @p0)", New Date(2024, 1, 1))
+        Azienda.Sql(db, "insert into DatiGenerali (ID, DataCons) values (1, @p0)", New Date(2024, 1, 1))
+        Azienda.Sql(db, "insert into ElencoFilesScadenze (IdTabella, Descrizione, Fatto) values (1, @p0, 0)", "AltriPagamenti")
+        Azienda.Sql(db, "insert into ElencoFilesScadenze (IdTabella, Descrizione, Fatto) values (2, @p0, 0)", "ClientiIncassi")
+        Azienda.Sql(db, "insert into ClientiIncassi (IdFornitore, RataNr, DataPagamento, ImportoPagamento, ImportoPagato) values (7003, 1, @p0, 300, 50)", New Date(2024, 5, 10))
+        Azienda.ModaliChiuse(Sub() Azienda.Chiama("CalcolaScadenziario", "Calcola_scadenze_mese"))
+        Dim t = Azienda.Sql(db, "select Mese, Anno, ClientiIncassi from ScadenzeMensili")
+        Assert.Equal({"5/2024:250"}, t.Rows.Cast(Of DataRow).Select(Function(r) r(0) & "/" & r(1) & ":" & CDec(r(2)).ToString("0.##", Globalization.CultureInfo.InvariantCulture)))
+    End Sub
 End Class
