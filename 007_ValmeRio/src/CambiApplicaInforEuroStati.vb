@@ -90,9 +90,11 @@ Friend Class CambiApplicaInforEuroStati
     End Sub
     Private Sub DataInizio_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Datainizio.Enter
         Stringa = DataStartElaborazione()
-        ' Every time the field gains focus, its text is replaced by the day after LaDataDef(). So
-        ' a date typed earlier is lost when the field is re-entered.
-        Datainizio.Text = CStr(System.DateTime.FromOADate(LaDataDef().ToOADate + 1))
+        ' Entering an empty field fills it with the day after LaDataDef(). A date typed earlier
+        ' is kept when the field is re-entered.
+        If IsNothing.IsNt(Datainizio.Text) Then
+            Datainizio.Text = CStr(System.DateTime.FromOADate(LaDataDef().ToOADate + 1))
+        End If
         With Datainizio
             .Select(0, Len(.Text))
         End With
