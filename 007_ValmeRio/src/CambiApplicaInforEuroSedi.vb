@@ -226,10 +226,11 @@ Err_:
 	Private Sub DataInizio_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Datainizio.Enter
 		Dim SConto1 As Double
 		Stringa = DataStartElaborazione()
-		' Every time the field gets focus, its text is replaced by the day after LaDataDef,
-		' discarding any typed date.
-		SConto1 = LaDataDef.ToOADate + CDbl(1)
-		Datainizio.Text = CStr(Date.FromOADate(SConto1))
+		' Entering an empty field fills it with the day after LaDataDef; a typed date is kept.
+		If IsNt(Datainizio.Text) Then
+			SConto1 = LaDataDef.ToOADate + CDbl(1)
+			Datainizio.Text = CStr(Date.FromOADate(SConto1))
+		End If
 		With Datainizio
 			.Select(0, Len(.Text))
 		End With
