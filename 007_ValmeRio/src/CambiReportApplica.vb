@@ -1053,13 +1053,14 @@ Public Class CambiReportApplica
         DcQuale.Text = CaricaValore("CambiWhat", Id_LinguaClient, "id", C_quale)
 
         ' Setting CheckState from code does not raise Click, so DataFat keeps its previous value
-        ' here, and DataRep is set only where the saved report-date choice is read.
+        ' here, and DataRep is set beside Check51 and Check50.
         If (C_quale <> 3) And (C_quale <> 7) Then
             Check51.Enabled = False
             Check50.Enabled = False
             Check2.Enabled = 0
             Check50.CheckState = System.Windows.Forms.CheckState.Unchecked
             Check51.CheckState = System.Windows.Forms.CheckState.Checked
+            DataRep = 1
             Check2.CheckState = System.Windows.Forms.CheckState.Checked
         Else
             Check51.Enabled = True
