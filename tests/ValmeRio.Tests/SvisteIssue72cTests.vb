@@ -1,0 +1,68 @@
+Imports System.Windows.Forms
+Imports Xunit
+
+''' <summary>
+''' Slips of issue 72 in the exchange-rate forms: the import of the InforEuro sheet, the direct
+''' rates by project and the application of the rates to a project's report.
+''' </summary>
+Public Class SvisteIssue72cTests
+    Inherits Contabilita
+    Implements IClassFixture(Of Azienda)
+
+    Public Sub New(ditta As Azienda)
+        MyBase.New(ditta)
+    End Sub
+
+    ''' <summary>The InforEuro import (Command1) with the currency column typed as a number but not
+    ''' confirmed with Enter: a message, and March's stored KES rate is still there (it was deleted
+    ''' before the sheet was read, and nothing was written in its place).</summary>
+    <Fact>
+    Public Sub UnaColonnaNonConfermataNonCancellaICambiDelPeriodo()
+        Azienda.Sql(Ditta.Db, "insert into CambiInfoEuro (IsoValuta, Inizio, Fine, Tasso) values ('KES', @p0, @p1, 125)", New Date(2024, 3, 1), New Date(2024, 3, 31))
+        Dim f = Azienda.Maschera("CambInfoEuroImportaCsv")
+        Controllo(f, "Inizio").Text = "01/03/2024"
+        Controllo(f, "Fine").Text = "31/03/2024"
+        Controllo(f, "CValuta").Text = "2"
+        Controllo(f, "CTasso").Text = "Col3"
+        Azienda.ModaliChiuse(Sub() Azienda.Evento(Controllo(f, "Command1"), "OnClick", EventArgs.Empty))
+        Assert.Equal(1, CInt(Azienda.Sql(Ditta.Db, "select count(*) from CambiInfoEuro where IsoValuta = 'KES' and Inizio = @p0", New Date(2024, 3, 1)).Rows(0)(0)))
+    End Sub
+
+    ''' <summary>Direct Rates with the Nairobi project chosen once and two KES rates entered one
+    ''' after the other (leaving the rate box saves each): both are stored under the project (the
+    ''' second was stored under no project).</summary>
+    <Fact>
+    Public Sub IlSecondoCambioDirettoRestaDelProgetto()
+        Azienda.Sql(Ditta.Db, "delete from CambiDiretti")
+        Dim f = Apri("CambiDiretti")
+        Scegli(f, "DcProgettoL2", 10000002)
+        For Each mese In {3, 4}
+            Scegli(f, "DCValute", 1002)
+            Controllo(f, "Inizio").Text = New Date(2024, mese, 1).ToString("dd/MM/yyyy")
+            Controllo(f, "Fine").Text = New Date(2024, mese, Date.DaysInMonth(2024, mese)).ToString("dd/MM/yyyy")
+            Controllo(f, "Tasso").Text = "140"
+            Azienda.ModaliChiuse(Sub() Azienda.Evento(Controllo(f, "Tasso"), "OnLeave", EventArgs.Empty))
+        Next
+        Dim t = Azienda.Sql(Ditta.Db, "select IdProgetto from CambiDiretti order by Inizio")
+        Assert.Equal({10000002, 10000002}, t.Rows.Cast(Of DataRow).Select(Function(r) CInt(r(0))))
+    End Sub
+
+    ''' <summary>Apply Rates to Report opened on the Nairobi project, whose rate kind (3) lets the
+    ''' dates be chosen and whose saved choice is the summary date: only the summary-date box is
+    ''' checked and the conversions go by the summary date (the report-date box was checked too and
+    ''' DataRep forced to the report date).</summary>
+    <Fact>
+    Public Sub IlProgettoConLaDataDiRiepilogoLaTieneAllApertura()
+        Dim prima = Azienda.Sql(Ditta.Db, "select IdWhat, UseDReport from progetti where ID = 10000002").Rows(0)
+        Azienda.Sql(Ditta.Db, "update progetti set IdWhat = 3, UseDReport = 0 where ID = 10000002")
+        Azienda.Campo("VariabiliComuni", "Id_Progetto") = 10000002.0
+        Try
+            Dim f = Apri("CambiReportApplica")
+            Assert.Equal({True, False}, {CType(Controllo(f, "Check50"), CheckBox).Checked, CType(Controllo(f, "Check51"), CheckBox).Checked})
+            Assert.False(CBool(Azienda.Campo("VariabiliComuni", "DataRep")))
+        Finally
+            Azienda.Campo("VariabiliComuni", "Id_Progetto") = 0.0
+            Azienda.Sql(Ditta.Db, "update progetti set IdWhat = @p0, UseDReport = @p1 where ID = 10000002", prima(0), prima(1))
+        End Try
+    End Sub
+End Class
