@@ -36,7 +36,7 @@ Public Class CambiTests
 
     ''' <summary>Opens CambiaIsoValuta from the menu's Button1 and fills it: the old currency, the new
     ''' one (KSH), the date, the rate and the exchange-difference account.</summary>
-    Private Shared Function Sostituzione(vecchia As Integer, data As String) As Form
+    Friend Shared Function Sostituzione(vecchia As Integer, data As String) As Form
         Clic(Apri("Avvio_Cambi"), "Button1")
         Assert.True(Azienda.Visibile("CambiaIsoValuta"))
         Dim f = Azienda.Maschera("CambiaIsoValuta")
