@@ -234,9 +234,9 @@ Partial Friend Class CespitiCorrezione
         ' the other list fails to load.
         CaricaDcBItemAmm()
 
-        ' As in CaricaDcBItemAmm, the looked-up text starts with NomeConto, so under Option10 it
-        ' matches no list item.
-        DCBItem.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_Conto)
+        ' As in CaricaDcBItemAmm, the looked-up text follows the list's order: ContoReport first
+        ' under Option10.
+        DCBItem.Text = CaricaValore("conti", If(Option10.Checked, "contoreport + ' ' + nomeconto", "nomeconto + ' ' + contoreport"), "idconto", C_Conto)
         DcBItemFondo0.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_ContoFondo)
         DcBItemQuota0.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_ContoQuota)
 
