@@ -234,8 +234,8 @@ errorpath:
 
         CaricaDcBItemAmm()
         DcProgettoL1.Text = CaricaValore("progetti", "titolobreve", "id", C_ProgettoAmm)
-        DcBItemFondo1.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_ContoFondoAmm)
-        DcBItemQuota1.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_ContoQuotaAmm)
+        DcBItemFondo1.Text = CaricaValore("conti", If(Option15.Checked, "contoreport + ' ' + nomeconto", "nomeconto + ' ' + contoreport"), "idconto", C_ContoFondoAmm)
+        DcBItemQuota1.Text = CaricaValore("conti", If(Option15.Checked, "contoreport + ' ' + nomeconto", "nomeconto + ' ' + contoreport"), "idconto", C_ContoQuotaAmm)
     End Sub
     Private Sub Visualizza()
 
