@@ -684,7 +684,7 @@ Errore:
     ''' DataFine, with every row ticked. It needs DataFine and a branch.
     ''' </summary>
     Private Sub DGACaricaChiusure()
-        If IsNt(DataFine.Text) Then Exit Sub
+        If IsNt(DataFine.Text) OrElse Not IsDate(DataFine.Text) Then Exit Sub
         If IsNt(C_Sede) = True Then Exit Sub
 
         Me.Cursor = System.Windows.Forms.Cursors.Default
