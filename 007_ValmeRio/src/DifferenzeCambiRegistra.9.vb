@@ -120,7 +120,7 @@ errore:
     Private Sub DGACaricaChiusure()
 
         ' A year-end date and a site are required, and without them nothing is rebuilt.
-        If IsNt(DataFine.Text) Then Exit Sub
+        If IsNt(DataFine.Text) OrElse Not IsDate(DataFine.Text) Then Exit Sub
 
         If IsNt(C_Sede) Then Exit Sub
         Cursor = Cursors.Default
