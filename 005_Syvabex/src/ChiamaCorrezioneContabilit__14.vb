@@ -161,7 +161,7 @@ Module ChiamaCorrezioneContabilità_14
 
 
         On Error Resume Next
-        If Not ControllaDate(cn_Appoggio.Fields("dataTransazione").Value, cn_Appoggio.Fields("DataReport").Value, cn_Appoggio.Fields("idprogettorendiconto").Value, Sede_Passaggio) Then
+        If Not IsNt(cn_Appoggio.Fields("idprogettorendiconto").Value) AndAlso Not ControllaDate(cn_Appoggio.Fields("dataTransazione").Value, cn_Appoggio.Fields("DataReport").Value, cn_Appoggio.Fields("idprogettorendiconto").Value, Sede_Passaggio) Then
             MsgBox(S_WrongDate(), vbOKOnly)
             errore = 1
             cn_Appoggio.Close()
