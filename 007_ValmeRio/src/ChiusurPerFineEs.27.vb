@@ -129,7 +129,7 @@ Partial Friend Class ChiusurPerFineEs
 
 		If IsNt(DescrizioneCPO.Text) Then DescrizioneCPO.Focus() : Exit Sub
 		If IsNt(DataTransazione.Text) Then DataTransazione.Focus() : Errore = True : MsgBox(S_SelProj) : Exit Sub
-		If IsNt(DataTransazione.Text) Then DataTransazione.Focus() : Errore = True : MsgBox(S_SelProj) : Exit Sub
+		If Not IsDate(DataTransazione.Text) Then DataTransazione.Focus() : Errore = True : MsgBox(S_WrongDate) : Exit Sub
 		If IsNt(DataFine.Text) Or Not IsDate(DataFine.Text) Then
 			Errore = True
 			MsgBox(S_WrongDate)
@@ -224,7 +224,7 @@ Partial Friend Class ChiusurPerFineEs
 
 		If IsNt(DescrizioneCPO.Text) Then DescrizioneCPO.Focus() : Exit Sub
 		If IsNt(DataTransazione.Text) Then DataTransazione.Focus() : Errore = True : MsgBox(S_SelProj) : Exit Sub
-		If IsNt(DataTransazione.Text) Then DataTransazione.Focus() : Errore = True : MsgBox(S_SelProj) : Exit Sub
+		If Not IsDate(DataTransazione.Text) Then DataTransazione.Focus() : Errore = True : MsgBox(S_WrongDate) : Exit Sub
 		If IsNt(DataFine.Text) Or Not IsDate(DataFine.Text) Then
 			Errore = True
 			MsgBox(S_WrongDate)
