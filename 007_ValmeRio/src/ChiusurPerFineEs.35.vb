@@ -145,10 +145,10 @@ Partial Class ChiusurPerFineEs
             Errore = True
             Exit Sub
         End If
-        If IsNt(DataTransazione.Text) Then
+        If Not IsDate(DataTransazione.Text) Then
             DataTransazione.Focus()
             Errore = True
-            MsgBox(S_SelProj)
+            MsgBox(S_WrongDate)
             Exit Sub
         End If
         If IsNt(DataFine.Text) Or Not IsDate(DataFine.Text) Then
