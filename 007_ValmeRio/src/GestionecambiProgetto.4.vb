@@ -330,7 +330,7 @@ L1:
         ' round(100*1000000/1234567, 2) = 81.00.
         sql = sql & vbCrLf & " europrelievi = round(importoprelievi * 1000000/ " & Int(TassoCalcolato * 1000000) & ", 2),"
         sql = sql & vbCrLf & " eurodepositi = round(importodepositi * 1000000/ " & Int(TassoCalcolato * 1000000) & ", 2)"
-        sql = sql & vbCrLf & ", tassocambio = round(" & Int(TassoCalcolato * 1000000) & "/1000000, 2)"
+        sql = sql & vbCrLf & ", tassocambio = round(" & Int(TassoCalcolato * 1000000) & "/1000000.0, 2)"
 
         sql = sql & vbCrLf & " where "
         sql = sql & vbCrLf & " ("
