@@ -21,7 +21,7 @@ Module CaricaValoriControlli
         Apici = Grid.ColumnCount - 1
         For J = 0 To Apici
 
-            If Grid.Columns(J).ToString = "spunta" Then
+            If Grid.Columns(J).Name = Chiave Then
                 Exit For
             End If
         Next J
@@ -829,7 +829,6 @@ Uscita:
         CaricaValoreDBTemp = ""
         Dim CnDbTemp As New ADODB.Connection
 
-        CnDbTemp.Open(ConnServer & "DATABase=" & NomeDbT)
         Err.Clear()
         If IsNt(Campo) = True Then
             Exit Function
@@ -848,6 +847,7 @@ Uscita:
         Dim Stringa As String
 
         Stringa = " select " & NomeCampo & " from " & Sorgente & " Where " & Codice & " = " & Campo
+        CnDbTemp.Open(ConnServer & "DATABase=" & NomeDbT)
         With Rs
             On Error GoTo Fine
             .Open(Stringa, CnDbTemp, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
