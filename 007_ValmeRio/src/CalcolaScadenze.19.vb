@@ -131,12 +131,11 @@ Partial Module CalcolaScadenze
         Dim anni As Integer = Year(VarData)
         giorni = giorni + GgScad
         mesi = mesi + N_Mesi
-        ' This wrap runs once and always subtracts 31, whatever the month's length. Day 25 plus 15
-        ' gives 40, which becomes day 9 of the next month. The remainder is at most 29, so giorni
-        ' ends at 31 or less.
+        ' This wrap runs once and subtracts the month's length. Day 25 plus 15 in a 31-day month
+        ' gives 40, which becomes day 9 of the next month.
         Select Case giorni
-            Case Is > 31
-                giorni = giorni - 31
+            Case Is > Day(DateSerial(anni, mesi + 1, 0))
+                giorni = giorni - Day(DateSerial(anni, mesi + 1, 0))
                 mesi = mesi + 1
 
         End Select
@@ -167,6 +166,7 @@ Partial Module CalcolaScadenze
                 Case Else
                     giorni = Giorno
                     mesi = mesi + 1
+                    If mesi > 12 Then mesi = mesi - 12 : anni = anni + 1
                     ' The checks are chained in the order mese1, mese2, mese3. Each match pushes
                     ' one more month and sets day 10.
                     Select Case mesi
@@ -202,6 +202,7 @@ Partial Module CalcolaScadenze
                 Case Else
                     giorni = Giorno
                     mesi = mesi + 1
+                    If mesi > 12 Then mesi = mesi - 12 : anni = anni + 1
                     Select Case mesi
                         Case mese1
                             mesi = mesi + 1
@@ -232,6 +233,7 @@ Partial Module CalcolaScadenze
                 Case Else
                     giorni = Giorno
                     mesi = mesi + 1
+                    If mesi > 12 Then mesi = mesi - 12 : anni = anni + 1
                     Select Case mesi
                         Case mese1
                             mesi = mesi + 1
@@ -260,6 +262,7 @@ Partial Module CalcolaScadenze
                 Case Else
                     giorni = Giorno
                     mesi = mesi + 1
+                    If mesi > 12 Then mesi = mesi - 12 : anni = anni + 1
                     Select Case mesi
                         Case mese1
                             mesi = mesi + 1
