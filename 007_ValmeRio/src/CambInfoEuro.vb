@@ -64,8 +64,8 @@ Private Sub DataGrid1_DoubleClick(ByVal eventSender As Object, ByVal eventArgs A
 End Sub
 
 Private Sub Fine_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Fine.Enter
-    ' An end date cannot be proposed without a start date, so focus goes back to it.
-    If IsNt(Inizio.Text) Then
+    ' An end date cannot be proposed without a valid start date, so focus goes back to it.
+    If IsNt(Inizio.Text) Or Not IsDate(Inizio.Text) Then
         Inizio.Focus()
         Exit Sub
     End If
