@@ -251,7 +251,7 @@ Partial Module CalcolaScadenze
 
         sql = "Delete From FornitoriPagamenti"
         sql = sql & vbCrLf & "            Where Not Exists(Select IdDebito from"
-        sql = sql & vbCrLf & "            FornitoriDebiti  where IdDebito =FornitoriDebiti.IdDebito )"
+        sql = sql & vbCrLf & "            FornitoriDebiti  where IdDebito =FornitoriPagamenti.IdDebito )"
         cn.Execute(sql)
 
         sql = "Delete From FornitoriRatePagamenti"
@@ -380,6 +380,8 @@ Partial Module CalcolaScadenze
         Dim IPGt As Double
         Dim IPGtval As Double
         Dim DataScad As Date
+        Dim C_Valuta As Object
+        Dim TassoCambio As Object
 
         ' Splits every payment row with NrRate > 1 in place. The existing row becomes instalment
         ' 1, and rows 2..NrRate are added for the same debt. Instalments 1..n-1 each get the total
@@ -397,6 +399,11 @@ Partial Module CalcolaScadenze
             .Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
             Do Until .EOF
+                ' Rows added below come after the others in the recordset and are not split again.
+                If !RataNr > 1 Then
+                    .MoveNext()
+                    Continue Do
+                End If
 
                 C_Contatto = !idFornitore
                 DataFat = !IdData
@@ -417,6 +424,8 @@ Partial Module CalcolaScadenze
                 Bloccata = !Bloccata
                 Riba = !Riba
                 Presentata = !Presentata
+                C_Valuta = !IdValuta.Value
+                TassoCambio = !TassoC.Value
                 ' NrRate is at least 2 here because of the NrRate > 1 filter, so this division
                 ' never divides by zero. ImportoPagamento and ImportoPagamentoVal are rounded
                 ' separately, and each keeps its own running total.
@@ -432,13 +441,13 @@ Partial Module CalcolaScadenze
                 !IdData = DataFat
                 !DataPagamento = DataPag
                 !ImportoPagamento = ipgval
-                !ImportoPagato = ipgval
+                !ImportoPagato = 0
                 !ImportoPagamentoVal = IPGNval
-                !ImportoPagatoVal = IPGNval
-                ' Writes instalment 1 back before AddNew is used. ImportoPagato and
-                ' ImportoPagatoVal are set to the instalment amounts, not to amounts actually
-                ' paid.
+                !ImportoPagatoVal = 0
+                ' Writes instalment 1 back before AddNew is used. Each instalment starts with
+                ' nothing paid, so payments can settle it.
                 .Update()
+                Dim Segno As Integer = .AbsolutePosition
                 For i = 2 To NrRate
 
 
@@ -464,11 +473,11 @@ Partial Module CalcolaScadenze
                     !IdData = DataFat
                     !DataPagamento = DataScad
                     !ImportoPagamento = ipgval
-                    !IdValuta = ipgval
+                    !IdValuta = C_Valuta
                     !ImportoPagamentoVal = IPGNval
-                    !TassoC = ipgval
-                    !ImportoPagato = ipgval
-                    !ImportoPagatoVal = IPGNval
+                    !TassoC = TassoCambio
+                    !ImportoPagato = 0
+                    !ImportoPagatoVal = 0
 
                     !idFornitore = C_Contatto
                     !IDPagamento = PagamentoIniziale
@@ -486,6 +495,8 @@ Partial Module CalcolaScadenze
                     .Update()
 
                 Next i
+                ' AddNew leaves the cursor on the last added row, so it goes back before moving on.
+                .AbsolutePosition = Segno
 
 
                 .MoveNext()
