@@ -36,7 +36,7 @@ Public Class CambiTests
 
     ''' <summary>Opens CambiaIsoValuta from the menu's Button1 and fills it: the old currency, the new
     ''' one (KSH), the date, the rate and the exchange-difference account.</summary>
-    Friend Shared Function Sostituzione(vecchia As Integer, data As String) As Form
+    Private Shared Function Sostituzione(vecchia As Integer, data As String) As Form
         Clic(Apri("Avvio_Cambi"), "Button1")
         Assert.True(Azienda.Visibile("CambiaIsoValuta"))
         Dim f = Azienda.Maschera("CambiaIsoValuta")
@@ -78,6 +78,16 @@ Public Class CambiTests
         Dim messaggi = ConfermaSi(Sostituzione(1002, "01/04/2024"))
         Assert.Contains(CStr(Azienda.Chiama("ModuleTraduzioni", "S_Salvo")), messaggi)
         Assert.Equal(1003, Valuta(9001))
+    End Sub
+
+    ''' <summary>Answering No to the question posts no conversion entries (they were posted
+    ''' whatever the answer).</summary>
+    <Fact>
+    Public Sub DireNoAllaSostituzioneNonRegistraLaConversione()
+        Movimento(9003, New Date(2024, 3, 10), 1002)
+        Dim f = Sostituzione(1002, "01/04/2024")
+        BudgetCambiTxtTests.Dialoghi(Sub() CType(Controllo(f, "Command1"), Button).PerformClick(), {}, DialogResult.No)
+        Assert.Equal(0, CInt(Azienda.Sql(Ditta.Db, "select count(*) from partitadoppia where Description = @p0", "Conversione Valuta ISO").Rows(0)(0)))
     End Sub
 
     <Fact>

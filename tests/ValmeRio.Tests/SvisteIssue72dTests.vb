@@ -2,8 +2,8 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 72 in the currency forms: the replacement of a currency (CambiaIsoValuta) and the
-''' Banca d'Italia rates applied to a project (Cambi_ApplicaUic).
+''' Slips of issue 72 in the currency forms: the Banca d'Italia rates (Cambi_ApplicaUic) and the
+''' average InforEuro rates (Cambi_ApplicaMediaInforEuro) applied to a project.
 ''' </summary>
 Public Class SvisteIssue72dTests
     Inherits Contabilita
@@ -11,21 +11,6 @@ Public Class SvisteIssue72dTests
 
     Public Sub New(ditta As Azienda)
         MyBase.New(ditta)
-        Dim db = ditta.Db
-        Azienda.Sql(db, "insert into valute (Id, Descrizione) select 1003, @p0 where not exists (select 1 from valute where Id = 1003)", "KSH")
-        Azienda.Sql(db, "insert into conti (IdConto, NomeConto, ContoReport, IdProgetto, IdGruppoCoge, idgruppi, IdMastro) select 300, @p0, 'E.01.1', 10000001, 52, 'E.01', 4 where not exists (select 1 from conti where IdConto = 300)", "Differenze cambio")
-        Azienda.Sql(db, "insert into contatorepd (Contatore, iddate, Descrizione) select 0, @p0, @p1 where not exists (select 1 from contatorepd)", New Date(2023, 12, 31), "Contatore Prima Nota")
-    End Sub
-
-    ''' <summary>Currencies > replace a currency (CambiaIsoValuta, Command1) with a KES balance on the
-    ''' Nairobi bank before the date, answering No to the question: no conversion entries are
-    ''' posted (they were, whatever the answer).</summary>
-    <Fact>
-    Public Sub DireNoAllaSostituzioneNonRegistraLaConversione()
-        Azienda.Sql(Ditta.Db, "insert into partitadoppia (NumeroTransazione, DataTransazione, IdConto, IdValuta, IdProgetto, ImportoDepositi) values (9101, @p0, 110, 1002, 10000002, 100)", New Date(2024, 3, 10))
-        Dim f = CambiTests.Sostituzione(1002, "01/04/2024")
-        BudgetCambiTxtTests.Dialoghi(Sub() CType(Controllo(f, "Command1"), Button).PerformClick(), {}, DialogResult.No)
-        Assert.Equal(0, CInt(Azienda.Sql(Ditta.Db, "select count(*) from partitadoppia where Description = @p0", "Conversione Valuta ISO").Rows(0)(0)))
     End Sub
 
     ''' <summary>Currencies > apply the Banca d'Italia rates to the project Pozzi Kenya
