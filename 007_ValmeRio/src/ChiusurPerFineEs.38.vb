@@ -207,6 +207,7 @@ Partial Friend Class ChiusurPerFineEs
 			End If
 		End If
 
+		Dim PostingFallito As Boolean
 		On Error Resume Next
 		iii = 0
 		Inizio = 0
@@ -243,6 +244,7 @@ Partial Friend Class ChiusurPerFineEs
 
 
 			Do Until rrcd0.EOF
+				PostingFallito = False
 
 				C_valuta1 = rrcd0.Fields("IdValuta").Value
 				C_Comp = rrcd0.Fields("IdSedeCompetenza").Value
@@ -257,7 +259,9 @@ Partial Friend Class ChiusurPerFineEs
 				Importo = rrcd0.Fields("ReportRateo").Value
 				Euro = rrcd0.Fields("Rateo").Value
 				'registrazione 2  da rateo a chiusura RR
+				Err.Clear()
 				Call RegistraRR(C_Comp, RadioB2, RadioB3)
+				PostingFallito = (Err.Number <> 0)
 SaltaRecordTrovato:
 
 
@@ -270,9 +274,9 @@ SaltaRecordTrovato:
 				End If
 				ProgressBar1.Value = PosizioneBarra
 				' Every visited row is deleted from the table, including rows skipped for a
-				' missing IdContoProventi or missing amounts. Under On Error Resume Next, an error
-				' while posting a row does not stop the loop, and the row is still deleted.
-				rrcd0.Delete()
+				' missing IdContoProventi or missing amounts, except a row whose posting failed. Under
+				' On Error Resume Next, that error does not stop the loop.
+				If Not PostingFallito Then rrcd0.Delete()
 				rrcd0.MoveNext()
 			Loop
 			ProgressBar1.Visible = False
