@@ -328,7 +328,7 @@ PROSEGUI1:
             Exit Sub
         End If
         If F_UsaUic() And Not IsNt(C_Sede) Then
-            TreatForms.LoadForm("CambiApplicaInforEuroSedi", True)
+            TreatForms.LoadForm("CambiApplicaUicSedi", True)
             CambiApplicaUicSedi.Datainizio.Text = DataInizio.Text
             CambiApplicaUicSedi.Datafine.Text = DataFine.Text
             Me.Hide()
@@ -587,6 +587,8 @@ PROSEGUI1:
 PROSEGUI3:
 
         RidimensionaRR()
+
+        CalcolaTotaliRR()
 
         ' The reload may move the current row, so the positions are read again.
         PosStart1RR = DataGridRisc.FirstDisplayedScrollingRowIndex
