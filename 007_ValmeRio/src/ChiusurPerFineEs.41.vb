@@ -19,8 +19,8 @@ Partial Friend Class ChiusurPerFineEs
 
         ' With no end date, nothing is loaded.
         If IsNothing.IsNt(DataFine.Text) Then Exit Sub
-        ' From here on a failing statement does not stop the routine, and the following steps
-        ' still run.
+        ' From here on a failing statement does not stop the routine by itself, except that a
+        ' failed delete or insert on the work table ends the load with a message.
         On Error Resume Next
         Dim DataOk As Date
         Me.Cursor = Cursors.WaitCursor
@@ -31,6 +31,11 @@ Partial Friend Class ChiusurPerFineEs
         sql = "Delete from " & NomeTabellaCPO
 
         cn.Execute(sql)
+        If Err.Number <> 0 Then
+            Me.Cursor = Cursors.Default
+            MsgBox(Err.Description, vbOKOnly)
+            Exit Sub
+        End If
 
         sql = "INSERT INTO " & NomeTabellaCPO & " ("
         sql = sql & vbCrLf & "   idgruppo"
@@ -119,6 +124,11 @@ Partial Friend Class ChiusurPerFineEs
 
         cn.Execute(sql)
         ProgressBar1.Visible = False
+        If Err.Number <> 0 Then
+            Me.Cursor = Cursors.Default
+            MsgBox(Err.Description, vbOKOnly)
+            Exit Sub
+        End If
 
         ' Rows without a contact carry 0 instead of null.
         sql = "update  " & NomeTabellaCPO & " set idcontatto = 0 where"
