@@ -91,7 +91,7 @@ Partial Friend Class ChiusurPerFineEs
         Carica_Saldi_Bilancio()
         ProgressBar2.Value = 0
 
-        On Error GoTo L0
+        On Error GoTo L1
 L0:
         ' SQL compares NULL = 0 as unknown, so nulls are zeroed first. Without this, the delete
         ' below would keep rows that have no amounts.
