@@ -85,6 +85,7 @@ Partial Friend Class ChiusurPerFineEs
         sql = sql + vbCrLf + " idprogettorendiconto, "
         sql = sql + vbCrLf + " idgruppo"
 
+        On Error GoTo ERR1
         rrcd0.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         ' With no postings in the range, the periods have already been shifted. Aggiorna_idAreaB
         ' is not called.
@@ -132,15 +133,22 @@ Partial Friend Class ChiusurPerFineEs
                     rrcd1.Fields("idconto").Value = rrcd0.Fields("idconto").Value
                     rrcd1.Fields("IdValuta").Value = rrcd0.Fields("IdValuta").Value
                     rrcd1.Fields("idprogettorendiconto").Value = rrcd0.Fields("idprogettorendiconto").Value
-                    rrcd1.Fields("IdSedeCompetenza").Value = rrcd0.Fields("IdSedeCompetenza").Value
-                    rrcd1.Fields("IdSedeAmm").Value = rrcd0.Fields("IdSedeAmm").Value
+                    If Not IsNt(rrcd0.Fields("IdSedeCompetenza").Value) Then
+                        rrcd1.Fields("IdSedeCompetenza").Value = rrcd0.Fields("IdSedeCompetenza").Value
+                    Else
+                        rrcd1.Fields("IdSedeCompetenza").Value = 1
+                    End If
+                    If Not IsNt(rrcd0.Fields("IdSedeAmm").Value) Then
+                        rrcd1.Fields("IdSedeAmm").Value = rrcd0.Fields("IdSedeAmm").Value
+                    Else
+                        rrcd1.Fields("IdSedeAmm").Value = 1
+                    End If
                     If Not IsNt(rrcd0.Fields("idContatto").Value) Then
                         rrcd1.Fields("idContatto").Value = rrcd0.Fields("idContatto").Value
                     Else
                         rrcd1.Fields("idContatto").Value = 0
                     End If
                     rrcd1.Fields("idconto").Value = rrcd0.Fields("idconto").Value
-                    rrcd1.Fields("idContatto").Value = rrcd0.Fields("idContatto").Value
                     rrcd1.Fields("IdGruppoCoge").Value = rrcd0.Fields("IdGruppo").Value
                 Case Else
                     rrcd1.MoveFirst()
