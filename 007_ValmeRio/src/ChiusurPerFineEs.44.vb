@@ -291,7 +291,7 @@ Partial Friend Class ChiusurPerFineEs
                             sql = sql & vbCrLf & "idconto = " & .Fields("idconto").Value
                             EseguiSqlComm(sql)
                             sql = "update  "
-                            sql = sql & vbCrLf & "BilancioRiassuntoDettagliato set IdAreaBil = 1"
+                            sql = sql & vbCrLf & "BilancioRiassuntoDettagliato set IdAreaBil = 2"
                             sql = sql & vbCrLf & "where "
                             sql = sql & vbCrLf & "idconto = " & .Fields("idconto").Value
                             EseguiSqlComm(sql)
@@ -302,7 +302,7 @@ Partial Friend Class ChiusurPerFineEs
                             sql = sql & vbCrLf & "idconto = " & .Fields("idconto").Value
                             EseguiSqlComm(sql)
                             sql = "update  "
-                            sql = sql & vbCrLf & "BilancioRiassuntoDettagliato set IdAreaBil = 1"
+                            sql = sql & vbCrLf & "BilancioRiassuntoDettagliato set IdAreaBil = 2"
                             sql = sql & vbCrLf & "where "
                             sql = sql & vbCrLf & "idconto = " & .Fields("idconto").Value
                             EseguiSqlComm(sql)
@@ -313,7 +313,7 @@ Partial Friend Class ChiusurPerFineEs
                             sql = sql & vbCrLf & "idconto = " & .Fields("idconto").Value
                             EseguiSqlComm(sql)
                             sql = "update  "
-                            sql = sql & vbCrLf & "BilancioRiassuntoDettagliato set IdAreaBil = 1"
+                            sql = sql & vbCrLf & "BilancioRiassuntoDettagliato set IdAreaBil = 3"
                             sql = sql & vbCrLf & "where "
                             sql = sql & vbCrLf & "idconto = " & .Fields("idconto").Value
                             EseguiSqlComm(sql)
@@ -324,7 +324,7 @@ Partial Friend Class ChiusurPerFineEs
                             sql = sql & vbCrLf & "idconto = " & .Fields("idconto").Value
                             EseguiSqlComm(sql)
                             sql = "update  "
-                            sql = sql & vbCrLf & "BilancioRiassuntoDettagliato set IdAreaBil = 1"
+                            sql = sql & vbCrLf & "BilancioRiassuntoDettagliato set IdAreaBil = 3"
                             sql = sql & vbCrLf & "where "
                             sql = sql & vbCrLf & "idconto = " & .Fields("idconto").Value
                             EseguiSqlComm(sql)
@@ -376,8 +376,8 @@ Partial Friend Class ChiusurPerFineEs
 
                     .MoveNext()
                 Loop
-                .Close()
             End If
+            .Close()
         End With
 
         sql = "select "
@@ -418,8 +418,8 @@ Partial Friend Class ChiusurPerFineEs
                     ProgressBar1.Value = passi_attuale
                     .MoveNext()
                 Loop
-                .Close()
             End If
+            .Close()
         End With
 
         sql = "select "
@@ -459,8 +459,8 @@ Partial Friend Class ChiusurPerFineEs
                     ProgressBar1.Value = passi_attuale
                     .MoveNext()
                 Loop
-                .Close()
             End If
+            .Close()
         End With
 
         sql = "select "
@@ -499,8 +499,8 @@ Partial Friend Class ChiusurPerFineEs
                     ProgressBar1.Value = passi_attuale
                     .MoveNext()
                 Loop
-                .Close()
             End If
+            .Close()
 
         End With
         Exit Sub
