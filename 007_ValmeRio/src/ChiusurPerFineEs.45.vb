@@ -59,7 +59,7 @@ errori:
         rrcd1.Open("select * from chiusura", cn_temp, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
         ' If the period has no movements, nothing is written to chiusura.
-        If rrcd0.EOF Then Exit Sub
+        If rrcd0.EOF Then rrcd0.Close() : rrcd1.Close() : Exit Sub
         ' MoveLast runs before RecordCount is read, then MoveFirst returns to the first row for
         ' the loop.
         rrcd0.MoveLast()
@@ -69,9 +69,9 @@ errori:
         Passi2 = ProgressBar1.Maximum / rrcd0.RecordCount
 
         rrcd0.MoveFirst()
-        ' From here on, a failing assignment or Update does not stop the loop; execution goes on
-        ' with the next statement.
-        On Error Resume Next
+        ' From here on, a failing assignment or Update stops the loop and the error is raised
+        ' to the caller.
+        On Error GoTo 0
         Do While rrcd0.EOF = False
 
             rrcd1.AddNew()
