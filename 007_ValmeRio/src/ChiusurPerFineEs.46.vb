@@ -83,7 +83,7 @@ Partial Friend Class ChiusurPerFineEs
         sql = sql & vbCrLf & " OR EXISTS (Select idprogettorendiconto From partitadoppia PP Inner JOIN GruppiCoge GC on PP.IdGruppo=GC.IdGruppo"
         sql = sql & vbCrLf & "              and ((IDMacro = 3) And (IdGruppi = N'C.II.5.02.3')"
         sql = sql & vbCrLf & "              OR (IDMacro = 3) And (IdGruppi Like N'C.IV%')"
-        sql = sql & vbCrLf & "              OR (IDMacro = 3) And (IdGruppi = N'C.II.5.I%')"
+        sql = sql & vbCrLf & "              OR (IDMacro = 3) And (IdGruppi Like N'C.II.5.I%')"
         sql = sql & vbCrLf & "              OR (IDMacro = 2) And (IdGruppi Like N'D.%'))"
         sql = sql & vbCrLf & "              AND idprogettorendiconto = partitadoppia.idprogettorendiconto "
         sql = sql & vbCrLf & "              AND IdSedeCompetenza = partitadoppia.IdSedeCompetenza"
@@ -161,7 +161,7 @@ Partial Friend Class ChiusurPerFineEs
         sql = sql & vbCrLf & "              and ("
         sql = sql & vbCrLf & "              (IDMacro = 3) And (IdGruppi = N'C.II.5.02.3')"
         sql = sql & vbCrLf & "              OR (IDMacro = 3) And (IdGruppi Like N'C.IV%')"
-        sql = sql & vbCrLf & "              OR (IDMacro = 3) And (IdGruppi = N'C.II.5.I%')"
+        sql = sql & vbCrLf & "              OR (IDMacro = 3) And (IdGruppi Like N'C.II.5.I%')"
         sql = sql & vbCrLf & "              )"
 
         sql = sql _
@@ -178,7 +178,7 @@ Partial Friend Class ChiusurPerFineEs
         sql = sql & vbCrLf & "              and ("
         sql = sql & vbCrLf & "              (IDMacro = 3) And (IdGruppi = N'C.II.5.02.3')"
         sql = sql & vbCrLf & "              OR (IDMacro = 3) And (IdGruppi Like N'C.IV%')"
-        sql = sql & vbCrLf & "              OR (IDMacro = 3) And (IdGruppi = N'C.II.5.I%')"
+        sql = sql & vbCrLf & "              OR (IDMacro = 3) And (IdGruppi Like N'C.II.5.I%')"
         sql = sql & vbCrLf & "              )"
 
 
@@ -402,8 +402,9 @@ Partial Friend Class ChiusurPerFineEs
 
 
         ' These labels start at zero so an empty table shows 0 instead of the previous run.
-        ' VDiffiCambiNr is not among them and keeps its earlier text when the sum is NULL.
+        ' VDiffiCambiNr is among them, so a NULL sum also leaves it at zero.
         Text41.Text = FormatNumber(0, 2)
+        VDiffiCambiNr.Text = FormatNumber(0, 2)
         VFdoRischiCambioP1.Text = FormatNumber(0, 2)
         SCambioP1.Text = FormatNumber(0, 2)
         SCambioA1.Text = FormatNumber(0, 2)
