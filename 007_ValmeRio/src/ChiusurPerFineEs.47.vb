@@ -73,6 +73,7 @@ Partial Class ChiusurPerFineEs
         StringaExportCPO1 = CommandDCPO.CommandText
         da.Clear()
         da.Load(CommandDCPO.ExecuteReader())
+        If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Exclamation)
         CommandDCPO.Dispose()
         DataGridDiffC.InitializeLifetimeService()
         Dim BSource As New System.Windows.Forms.BindingSource(da, Nothing)
@@ -119,7 +120,7 @@ Partial Class ChiusurPerFineEs
 
         ' Column 17 (SaldoGiroconto, "Totale G/C") is set editable and the other columns in the
         ' loop are set read-only.
-        For i = 0 To DataGrid1.Columns.Count - 1
+        For i = 0 To DataGridDiffC.Columns.Count - 1
             If i <> 17 Then
                 DataGridDiffC.Columns(i).ReadOnly = True
             Else
@@ -289,8 +290,8 @@ Partial Class ChiusurPerFineEs
             .Refresh()
         End With
 
-        For i = 0 To DataGrid1.Columns.Count - 1
-            DataGrid1.Columns(i).ReadOnly = True
+        For i = 0 To DataGridDiffCComp.Columns.Count - 1
+            DataGridDiffCComp.Columns(i).ReadOnly = True
         Next
         DataGridDiffCComp.Columns(0).HeaderText = "Sede"
         DataGridDiffCComp.Columns(1).HeaderText = "Val"
@@ -431,8 +432,8 @@ Partial Class ChiusurPerFineEs
 
         End With
 
-        For i = 0 To DataGrid1.Columns.Count - 1
-            DataGrid1.Columns(i).ReadOnly = True
+        For i = 0 To DataGridDiffCCompPr.Columns.Count - 1
+            DataGridDiffCCompPr.Columns(i).ReadOnly = True
         Next
         DataGridDiffCCompPr.Columns(0).HeaderText = "Progetto"
         DataGridDiffCCompPr.Columns(1).HeaderText = "Val"
