@@ -147,9 +147,9 @@ Partial Class ChiusurPerFineEs
         ' idprogettorendiconto is a grouped column, so this HAVING works as a plain row filter on
         ' the chosen project.
         pp = pp & vbNewLine & " HAVING ((( P.idprogettorendiconto)=" & C_Progetto & "))"
-        ' UNION, unlike UNION ALL, merges rows that are identical across branches. Two groups with
-        ' equal columns and equal totals show up once.
-        pp = pp & vbNewLine & " UNION  SELECT "
+        ' UNION ALL, unlike UNION, keeps rows that are identical across branches. Two groups with
+        ' equal columns and equal totals both show up.
+        pp = pp & vbNewLine & " UNION ALL SELECT "
 
         pp = pp & vbNewLine & "'" & Replace(IsoValuta, "'", "''") & "' as IsoValuta , "
         pp = pp & vbNewLine & "'" & DataIni & "' as Inizio , "
@@ -243,7 +243,7 @@ Partial Class ChiusurPerFineEs
         End If
         pp = pp & vbNewLine & " HAVING ((( P.idprogettorendiconto)=" & C_Progetto & "))"
 
-        pp = pp & vbNewLine & " UNION  SELECT "
+        pp = pp & vbNewLine & " UNION ALL SELECT "
         pp = pp & vbNewLine & "'" & Replace(IsoValuta, "'", "''") & "' as IsoValuta , "
         pp = pp & vbNewLine & "'" & DataIni & "' as Inizio , "
         pp = pp & vbNewLine & "'" & DataFin & "' as Fine , "
