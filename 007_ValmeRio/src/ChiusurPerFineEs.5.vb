@@ -133,12 +133,15 @@ Partial Friend Class ChiusurPerFineEs
             DataGridCCG.Rows(PosDgvCCG1).Cells(ColRif).Value = SalvaValore
             Exit Sub
         End If
-        ' Dots become commas before the conversion to Double, e.g. "12.5" becomes "12,5". That
-        ' reads as 12.5 only where the comma is the decimal separator.
+        ' The text is converted to Double with the current regional settings, so thousands and
+        ' decimal separators are read as the user typed them. A value that is not a number puts
+        ' the old value back and nothing is saved.
         If IsNumeric(CampoCCG) = True Then
-            CampoCCG = Replace(CampoCCG, ".", ",")
-            Vt = CampoCCG
+            Vt = CDbl(CampoCCG)
             CampoCCG = Vt
+        Else
+            DataGridCCG.Rows(PosDgvCCG1).Cells(ColRif).Value = SalvaValore
+            Exit Sub
         End If
 
 
@@ -185,8 +188,8 @@ Partial Friend Class ChiusurPerFineEs
         End If
 
 
-' All three write branches join here. Resume Next at L0 also lets a failing step continue to the
-' following statement.
+' All three write branches join here. A failing step goes to L0, which reports the error and
+' puts the old value back.
 Prossimo:
         RidimensionaCCG()
         PosStartCCG1 = DataGridCCG.FirstDisplayedScrollingRowIndex
@@ -194,7 +197,15 @@ Prossimo:
         PosDgvCCG1 = DataGridCCG.CurrentRow.Index
         Exit Sub
 L0:
-        Resume Next
+        MsgBox(Err.Description, vbExclamation)
+        Resume Fallito
+Fallito:
+        On Error Resume Next
+        If rrcd1.State <> ObjectStateEnum.adStateClosed Then
+            rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        DataGridCCG.Rows(PosDgvCCG1).Cells(ColRif).Value = SalvaValore
     End Sub
 
     Private Sub DataGridCCG_CellEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridCCG.CellEnter
