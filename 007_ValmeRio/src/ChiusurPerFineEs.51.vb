@@ -296,11 +296,16 @@ Partial Class ChiusurPerFineEs
         ' This closes the parenthesis opened after "as".
         cmd += vbCrLf & " )"
 
-        ' From here any error resumes at the following line, so RefreshLinks runs whether or not
-        ' the CREATE VIEW succeeded.
-        On Error GoTo lblerr
+        ' A failed CREATE VIEW is reported and ends the routine. After it any error resumes at
+        ' the following line.
+        Err.Clear()
 
         cn.Execute(cmd)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Sub
+        End If
+        On Error GoTo lblerr
 
         RefreshLinks()
         Exit Sub
@@ -529,15 +534,26 @@ lblerr:
 
             ' This opens a single-column recordset for the edited row, keyed by IdTransazione,
             ' with ADODB keyset cursor (1) and pessimistic lock (2). If no row matches, Fields(0)
-            ' fails and lblerr resumes past it.
+            ' fails and the edit is reverted.
             sql = "Select  " & MFieldName & " from " & NomeTabellaUFC
             sql += vbCrLf & " where  IdTransazione=" & N_RigaGDC
 
+            On Error Resume Next
+            Err.Clear()
             .Open(sql, cn, 1, 2)
 
             .Fields(0).Value = valore
             .Update()
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description)
+                .CancelUpdate()
+                If .State <> 0 Then .Close()
+                DataGridDiffC.Rows(PosDgvDCPO1).Cells(MFieldName).Value = SalvaValore
+                SalvaValore = ""
+                Exit Sub
+            End If
             .Close()
+            On Error GoTo lblerr
 
         End With
         ' The grid is resized and totals recomputed only after a saved SaldoGiroconto value.
