@@ -257,7 +257,7 @@ Partial Class ChiusurPerFineEs
         Dim C1 As Double
         Dim Contatore As Double
 
-        If (IsNothing.IsNt(DataTransazione.Text)) Then
+        If (IsNothing.IsNt(DataTransazione.Text)) OrElse IsDate(DataTransazione.Text) = False Then
             DataTransazione.Focus()
             Exit Sub
         End If
@@ -349,14 +349,23 @@ Partial Class ChiusurPerFineEs
             sql = sql & vbNewLine & " ,  [ProvGiroconto] [ProvGiroconto] (18,2)  NULL "
 
             sql = sql & vbNewLine & " ,  [SaldoGiroconto] [Decimal] (18,2)  NULL "
+            On Error Resume Next
+            Err.Clear()
             Dim SaldoGiroconto As Double = DataGridDiffC.Rows(C_rig).Cells("SaldoGiroconto").Value
 
             If IsNothing.IsNt(SaldoGiroconto) = False Then
                 Aggiorna_LggGCFdo(DataGridDiffC, C_rig)
             End If
 
-            ' Every flagged row is deleted from NomeTabellaUFC by idtransazione, including rows
-            ' with no SaldoGiroconto to post.
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description)
+                Err.Clear()
+                C_rig = C_rig + 1
+                Continue Do
+            End If
+
+            ' Every flagged row whose posting did not fail is deleted from NomeTabellaUFC by
+            ' idtransazione, including rows with no SaldoGiroconto to post.
             sql = "Delete From " & NomeTabellaUFC
 
             sql = sql & vbNewLine & " where idtransazione =" & DataGridDiffC.Rows(C_rig).Cells("idtransazione").Value
