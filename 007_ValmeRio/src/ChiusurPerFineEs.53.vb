@@ -195,7 +195,7 @@ Partial Friend Class ChiusurPerFineEs
             DataGridCApp.Columns(i).ReadOnly = False
         Next i
 
-        For i = 10 To CInt(DataGrid1.Columns.Count - 1)
+        For i = 10 To CInt(DataGridCApp.Columns.Count - 1)
             DataGridCApp.Columns(i).ReadOnly = True
         Next i
 
