@@ -78,6 +78,7 @@ Partial Class ChiusurPerFineEs
         sql &= vbCrLf & "          datatransazione between " & StringaData(DataInizio.Text) & " and " & StringaData(DataFine.Text)
         sql &= vbCrLf & "      and  (idprogettorendiconto = " & NomeTabellaCPr_Cr & ".IdProgetto)"
         sql &= vbCrLf & "      and  ( IdValuta = " & NomeTabellaCPr_Cr & ".IdValuta)"
+        sql &= vbCrLf & "      and  ( IdSedeCompetenza = " & NomeTabellaCPr_Cr & ".IdSedeCompetenza)"
         sql &= vbCrLf & "      AND  (IdConto =" & idcontoItalia & "))"
 
 
@@ -89,6 +90,7 @@ Partial Class ChiusurPerFineEs
         sql &= vbCrLf & "          datatransazione between " & StringaData(DataInizio.Text) & " and " & StringaData(DataFine.Text)
         sql &= vbCrLf & "      and  (idprogettorendiconto = " & NomeTabellaCPr_Cr & ".IdProgetto)"
         sql &= vbCrLf & "      and  ( IdValuta = " & NomeTabellaCPr_Cr & ".IdValuta)"
+        sql &= vbCrLf & "      and  ( IdSedeCompetenza = " & NomeTabellaCPr_Cr & ".IdSedeCompetenza)"
         sql &= vbCrLf & "      AND  (IdConto =" & idcontoLoco & "))"
 
         EseguiSqlComm(sql)
@@ -99,6 +101,7 @@ Partial Class ChiusurPerFineEs
         sql &= vbCrLf & "          datatransazione between " & StringaData(DataInizio.Text) & " and " & StringaData(DataFine.Text)
         sql &= vbCrLf & "      and  (idprogettorendiconto = " & NomeTabellaCPr_Cr & ".IdProgetto)"
         sql &= vbCrLf & "      and  ( IdValuta = " & NomeTabellaCPr_Cr & ".IdValuta)"
+        sql &= vbCrLf & "      and  ( IdSedeCompetenza = " & NomeTabellaCPr_Cr & ".IdSedeCompetenza)"
         sql &= vbCrLf & "      AND (IdConto =" & idcontoProventi & "))"
 
         EseguiSqlComm(sql)
@@ -108,6 +111,7 @@ Partial Class ChiusurPerFineEs
         sql &= vbCrLf & "          datatransazione between " & StringaData(DataInizio.Text) & " and " & StringaData(DataFine.Text)
         sql &= vbCrLf & "      and  (idprogettorendiconto = " & NomeTabellaCPr_Cr & ".IdProgetto)"
         sql &= vbCrLf & "      and  ( IdValuta = " & NomeTabellaCPr_Cr & ".IdValuta)"
+        sql &= vbCrLf & "      and  ( IdSedeCompetenza = " & NomeTabellaCPr_Cr & ".IdSedeCompetenza)"
         sql &= vbCrLf & "      AND (IdConto =" & idcontoItalia & "))"
 
 
@@ -118,6 +122,7 @@ Partial Class ChiusurPerFineEs
         sql &= vbCrLf & "          datatransazione between " & StringaData(DataInizio.Text) & " and " & StringaData(DataFine.Text)
         sql &= vbCrLf & "      and  (idprogettorendiconto = " & NomeTabellaCPr_Cr & ".IdProgetto)"
         sql &= vbCrLf & "      and  ( IdValuta = " & NomeTabellaCPr_Cr & ".IdValuta)"
+        sql &= vbCrLf & "      and  ( IdSedeCompetenza = " & NomeTabellaCPr_Cr & ".IdSedeCompetenza)"
         sql &= vbCrLf & "      AND (IdConto =" & idcontoLoco & "))"
 
         EseguiSqlComm(sql)
@@ -128,6 +133,7 @@ Partial Class ChiusurPerFineEs
         sql &= vbCrLf & "          datatransazione between " & StringaData(DataInizio.Text) & " and " & StringaData(DataFine.Text)
         sql &= vbCrLf & "      and  (idprogettorendiconto = " & NomeTabellaCPr_Cr & ".IdProgetto)"
         sql &= vbCrLf & "      and  ( IdValuta = " & NomeTabellaCPr_Cr & ".IdValuta)"
+        sql &= vbCrLf & "      and  ( IdSedeCompetenza = " & NomeTabellaCPr_Cr & ".IdSedeCompetenza)"
         sql &= vbCrLf & "      AND (IdConto =" & idcontoProventi & "))"
 
 
@@ -353,7 +359,7 @@ Partial Class ChiusurPerFineEs
 
         '*****************budget*
 
-        sql &= vbCrLf & "Update progettitermine Set TassoBudget = 1"
+        sql = "Update progettitermine Set TassoBudget = 1"
         sql &= vbCrLf & "WHERE(SELECT idvalutaReport FROM Progetti Where  Progetti.Id=progettitermine.Id) = 1001"
         sql &= vbCrLf & " And id = " & Id_Progetto
         cn.Execute(sql)
