@@ -139,11 +139,11 @@ Partial Friend Class ChiusurPerFineEs
         Next
 
         For i = 9 To 11
-            DataGridCPr_Cr.Columns(i).ReadOnly = False
+            DataGridCPr_Cr.Columns(i).ReadOnly = True
         Next
 
 
-        For i = 12 To DataGrid1.Columns.Count - 1
+        For i = 13 To DataGridCPr_Cr.Columns.Count - 1
             DataGridCPr_Cr.Columns(i).ReadOnly = True
         Next
 
@@ -227,6 +227,7 @@ Partial Friend Class ChiusurPerFineEs
 
         ' Only a click on the Sel column goes on to update the selection.
         If LCase(campo) <> "sel" Then Exit Sub
+        If e.RowIndex < 0 Then Exit Sub
 
 
         CheckVal = ControllaCheckCell(DataGridCPr_Cr, e.ColumnIndex)
@@ -495,9 +496,16 @@ Partial Friend Class ChiusurPerFineEs
 
         Exit Sub
 
-' Any failing step is skipped, so the remaining updates and the grid reload still run.
+' A failing step stops the save: the error is shown and the value before the edit is put back.
 ErrControllo:
-        Resume Next
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation)
+        If rrcd1.State = ObjectStateEnum.adStateOpen Then
+            If rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        DataGridCPr_Cr.Rows(PosDgvCPr_Cr).Cells(campo).Value = SalvaValore
+        SalvaValore = ""
+        N_rigaCPr_Cr = 0
 
     End Sub
 
