@@ -104,7 +104,7 @@ Partial Class ChiusurPerFineEs
         If IsNt(C_Progetto) And IsNt(C_Sede) Then
         End If
         If IsNt(DescrizioneChiusuraCPr_Cr) Then DescrizioneChiusuraCPr_Cr.Focus() : Exit Sub
-        If Not CDate(DataTransazione.Text) > LaDataDef() Then DataTransazione.Focus()
+        If Not CDate(DataTransazione.Text) > LaDataDef() Then DataTransazione.Focus() : Exit Sub
 
         ' From here each failing statement is skipped, so one bad row does not stop the passes
         ' that follow.
@@ -112,6 +112,8 @@ Partial Class ChiusurPerFineEs
         iii = 0
         Inizio = 0
         Fine = 0
+        N_TransRR1 = 0
+        N_TransRR2 = 0
         ' Both date arguments are the transaction date. When the check fails, nothing is posted.
         If Not ControllaDate(DataTransazione.Text, DataTransazione.Text, 10000001, Id_SedeGlobale) Then Exit Sub
         ProgressBar1.Visible = True
@@ -135,8 +137,8 @@ Partial Class ChiusurPerFineEs
         If Not rrcd0.EOF Then
             rrcd0.MoveLast()
             N_TransRR1 = 0
-            ' Example: a Maximum of 100 with 40 rows gives a step of 2.5. N_TransRR1 is reset only
-            ' when at least one row is selected.
+            ' Example: a Maximum of 100 with 40 rows gives a step of 2.5. N_TransRR1 is also reset
+            ' at the start of this handler.
             PassiBarra = CDbl(ProgressBar1.Maximum) / CDbl(rrcd0.RecordCount)
             ProgressBar1.Visible = True
             PosizioneBarra = 0
@@ -226,7 +228,7 @@ a1:
             ' A null badge is passed as an empty string.
             If Not IsDBNull(rrcd0.Fields("BadgeD").Value) Then bg1 = rrcd0.Fields("BadgeD").Value
 
-            DGAChiudiSaldiDcIntroiti(C_Progetto1, C_Comp, C_valuta1, N_Entrate, CdIdContoL, CdIdContattoL, bg1)
+            If Not IsDBNull(rrcd0.Fields("IdContoPr").Value) And Not IsDBNull(rrcd0.Fields("IdContattoPr").Value) Then DGAChiudiSaldiDcIntroiti(C_Progetto1, C_Comp, C_valuta1, N_Entrate, CdIdContoL, CdIdContattoL, bg1)
 
             If CDbl(PosizioneBarra) + PassiBarra < ProgressBar1.Maximum Then
                 PosizioneBarra += PassiBarra
@@ -291,7 +293,7 @@ a1:
             Dim bg1 = ""
             If Not IsDBNull(rrcd0.Fields("BadgeCrI").Value) Then bg1 = rrcd0.Fields("BadgeCrI").Value
 
-            DGAChiudiSaldiDcIntroiti(C_Progetto1, C_Comp, C_valuta1, N_Entrate, CdIdContoL, CdIdContattoL, bg1)
+            If Not IsDBNull(rrcd0.Fields("IdContoCrHq").Value) And Not IsDBNull(rrcd0.Fields("IdContattoCrHq").Value) Then DGAChiudiSaldiDcIntroiti(C_Progetto1, C_Comp, C_valuta1, N_Entrate, CdIdContoL, CdIdContattoL, bg1)
 
             If CDbl(PosizioneBarra) + PassiBarra < ProgressBar1.Maximum Then
                 PosizioneBarra += PassiBarra
@@ -353,7 +355,7 @@ a1:
             If Not IsDBNull(rrcd0.Fields("BadgeCrL").Value) Then bg1 = rrcd0.Fields("BadgeCrL").Value
             Dim CdIdContoS = CDbl(rrcd0.Fields("IdContoCrLoco").Value)
 
-            DGAChiudiSaldiDcIntroiti(C_Progetto1, C_Comp, C_valuta1, N_Entrate, CdIdContoS, CdIdContattoL, bg1)
+            If Not IsDBNull(rrcd0.Fields("IdContoCrLoco").Value) And Not IsDBNull(rrcd0.Fields("IdContattoCrLoco").Value) Then DGAChiudiSaldiDcIntroiti(C_Progetto1, C_Comp, C_valuta1, N_Entrate, CdIdContoS, CdIdContattoL, bg1)
 
             If CDbl(PosizioneBarra) + PassiBarra < ProgressBar1.Maximum Then
                 PosizioneBarra += PassiBarra
@@ -367,7 +369,7 @@ a1:
         ProgressBar1.Visible = False
         rrcd0.Close()
 
-        ' Reports the two transaction counters. N_TransRR2 is not reset in this handler.
+        ' Reports the two transaction counters. Both are reset at the start of this handler.
         MsgBox(S_InfoRegTra() + CStr(N_TransRR1) + S_InfoAnd() + CStr(N_TransRR2))
 
         Sede_Passaggio = 0
