@@ -74,9 +74,8 @@ Partial Friend Class ChiusurPerFineEs
 		sql &= vbCrLf & " P.IDsedecompetenza, "
 		sql &= vbCrLf & " P.IdProgettorendiconto "
 
-		' Only groups whose income balance is nonzero are kept, even when their expense balance is
-		' nonzero.
-		sql &= vbCrLf & " HAVING SUM(P.EuroDepositi - P.EuroPrelievi) <>0"
+		' Groups are kept when their income balance or their expense balance is nonzero.
+		sql &= vbCrLf & " HAVING SUM(P.EuroDepositi - P.EuroPrelievi) <>0 OR SUM(P.DareRendiconto - P.AvereRendiconto) <>0"
 
 
 		On Error GoTo Err_
