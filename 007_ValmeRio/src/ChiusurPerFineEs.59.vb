@@ -225,6 +225,7 @@ errore:
         Dim Colonna As String = DataGridCaOng.Columns(e.ColumnIndex).Name
 
         If Not (Colonna = "Sel" Or Colonna = "Loco") Then Exit Sub
+        If e.RowIndex < 0 Then Exit Sub
         PosStartCaONG = DataGridCaOng.FirstDisplayedScrollingRowIndex
         PosDgvCaONG = DataGridCaOng.CurrentRow.Index
 
