@@ -180,7 +180,7 @@ Err_:
                     Dim DataDal As Date
                     Dim DataAl As Date
                     DataDal = DataTransazione.Text
-                    DataAl = DataTransazione.Text
+                    DataAl = DataFine.Text
                     Dim sTMov As Double = 0
                     Dim sTEuro As Double
 
@@ -201,7 +201,7 @@ Err_:
                         Inizio = 0
 
                         ' Only marked rows (spunta not 0) are closed; unmarked rows are still
-                        ' deleted from the working table at the end.
+                        ' deleted from the working table at the end when every marked row posted.
                         sql = "select * from " & NomeTabellaCCG & " where not spunta = 0"
                         rrcd0.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
@@ -222,6 +222,8 @@ Err_:
                         nr_recordCCG = 0
                         Inizio = 0
                         Fine = 0
+                        Dim ErrCCG As Boolean = False
+                        Dim ErrRigaCCG As Boolean
 
 
                         Do While Not rrcd0.EOF
@@ -229,6 +231,7 @@ Err_:
                             ' From here on, a failing statement in a row is skipped and the loop
                             ' goes on to the next row.
                             On Error Resume Next
+                            ErrRigaCCG = False
                             sql = sql & vbCrLf & "  , SaldoValuta"
                             sql = sql & vbCrLf & "  , SaldoEuro"
                             sql = sql & vbCrLf & "  , SaldoEuroConv"
@@ -253,9 +256,16 @@ Err_:
                                 ' values after the loop drive the counter and the numbering series
                                 ' update.
                                 Call ChiudiGConti(C_ContoCCG, importoCCG, EuroCCG, CDate(DataFine.Text), CDate(DataTransazione.Text), (DescrizioneCCG.Text), Name, nr_recordCCG, Inizio, Fine)
+                                ErrRigaCCG = (Err.Number <> 0)
                                 Nr_RecordTCCG.Text = CStr(nr_recordCCG)
                                 rrcd4.Close()
 
+                            End If
+
+                            If ErrRigaCCG Then
+                                ErrCCG = True
+                            Else
+                                rrcd0.Delete()
                             End If
 
                             ' The bar wraps to 0 instead of reaching Maximum. With Maximum 100 and
@@ -280,10 +290,10 @@ Err_:
 
                         ProgressBar1.Visible = False
 
-                        ' The working table is emptied only after every marked row has been
-                        ' processed, so no marked row is lost before posting.
+                        ' The working table is emptied only when every marked row has been
+                        ' posted, so no marked row is lost before posting.
                         sql = "Delete from " & NomeTabellaCCG
-                        cn.Execute(sql)
+                        If Not ErrCCG Then cn.Execute(sql)
 
                         RidimensionaCCG()
                         Me.Cursor = Cursors.Default
