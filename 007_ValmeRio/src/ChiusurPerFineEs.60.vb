@@ -327,7 +327,7 @@ SaltaRecordOao:
 
             ' This runs after MoveNext, so it deletes the row just posted, not the row the cursor
             ' now points at. A skipped row leaves txtcomando empty.
-            cn.Execute(txtcomando)
+            If Not IsNt(txtcomando) Then cn.Execute(txtcomando)
         Loop
 
 
