@@ -7,8 +7,8 @@ Partial Friend Class ChiusurPerFineEs
     ''' refreshes the closing balances.
     ''' </summary>
     Private Sub CaricaChiusuraEvdarex()
-        ' Any failing statement is skipped and the next one runs. A failed INSERT therefore still
-        ' lets the UPDATEs work on the rows already present.
+        ' A failing statement shows its error to the user and stops the closing, so no later
+        ' UPDATE works on partial values.
         On Error GoTo errore
         ' Each workstation writes to its own table, whose name ends with NomePc, so concurrent
         ' closings on different PCs do not share rows.
@@ -54,13 +54,12 @@ Partial Friend Class ChiusurPerFineEs
         sql = sql & vbCrLf & " SELECT "
         sql = sql & vbCrLf & "   'Chiusura Fine Esercizio' "
         sql = sql & vbCrLf & " , P.IDProgetto "
-        sql = sql & vbCrLf & " , AreaBilProgetti.CoFin   "
+        sql = sql & vbCrLf & " , COALESCE(AreaBilProgetti.CoFin,0)   "
         sql = sql & vbCrLf & " , Sum(EuroDepositi-EuroPrelievi) "
 
         ' QuotaDonor is whatever share the partner and third parties leave, e.g. QuotaOng 20 and
-        ' QuotaTerzi 10 give 70. If either is NULL the result is NULL, which the zero defaults
-        ' below turn into 0.
-        sql = sql & vbCrLf & " , (100-QuotaOng-QuotaTerzi) "
+        ' QuotaTerzi 10 give 70. A NULL share counts as 0, matching the zero defaults below.
+        sql = sql & vbCrLf & " , (100-COALESCE(QuotaOng,0)-COALESCE(QuotaTerzi,0)) "
         sql = sql & vbCrLf & " , QuotaOng  "
         sql = sql & vbCrLf & " , QuotaTerzi  "
         ' These zeros fill the remaining columns, which the UPDATEs below set. The SELECT must
@@ -98,7 +97,7 @@ Partial Friend Class ChiusurPerFineEs
         sql = sql & vbCrLf & " FROM Progetti"
         sql = sql & vbCrLf & " INNER JOIN PartitaDoppia P on Progetti.id=p.idProgetto"
         ' A LEFT JOIN is used so that a project without an AreaBilProgetti row is still inserted,
-        ' with CoFin NULL.
+        ' with CoFin 0.
         sql = sql & vbCrLf & " LEFT JOIN AreaBilProgetti ON AreaBilProgetti.Idprogetto = progetti.ID"
 
 
@@ -115,7 +114,7 @@ Partial Friend Class ChiusurPerFineEs
 
         sql = sql & vbCrLf & " GROUP BY"
         sql = sql & vbCrLf & "  P.IDProgetto "
-        sql = sql & vbCrLf & " , AreaBilProgetti.CoFin   "
+        sql = sql & vbCrLf & " , COALESCE(AreaBilProgetti.CoFin,0)   "
         sql = sql & vbCrLf & " , QuotaOng  "
         sql = sql & vbCrLf & " , QuotaTerzi  "
         ' The INSERT has to run before the UPDATEs, which only act on rows already in the table.
@@ -296,10 +295,10 @@ Partial Friend Class ChiusurPerFineEs
         cn.Execute(sql)
 
         ' This adds the project's master-1, group A.1.1 balance to the cost balance set just
-        ' above. If either sum finds no rows the result is NULL, and the defaults below then store
-        ' 0.
+        ' above. An A.1.1 sum over no rows counts as 0. If the cost sum finds no rows the result
+        ' is NULL, and the defaults below then store 0.
         sql = "UPDATE ChiusuraFE" & NomePc & " SET SaldoCEconomico =SaldoCEconomico +"
-        sql = sql & vbCrLf & "(SELECT Sum(EuroDepositi-EuroPrelievi) "
+        sql = sql & vbCrLf & "COALESCE((SELECT Sum(EuroDepositi-EuroPrelievi) "
         sql = sql & vbCrLf & " FROM PartitaDoppia P"
         sql = sql & vbCrLf & " INNER JOIN Conti C On C.IdConto = P.IdConto"
         sql = sql & vbCrLf & " WHERE "
@@ -310,7 +309,7 @@ Partial Friend Class ChiusurPerFineEs
         sql = sql & vbCrLf & "       And (C.IdGruppi='A.1.1') "
         sql = sql & vbCrLf & "     )"
         sql = sql & vbCrLf & "   )"
-        sql = sql & vbCrLf & ")"
+        sql = sql & vbCrLf & "),0)"
         cn.Execute(sql)
 
         sql = sql & vbCrLf & " , SCProventiNoDonor "
@@ -429,7 +428,8 @@ Partial Friend Class ChiusurPerFineEs
         Exit Sub
 
 errore:
-        Resume Next
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
+        Exit Sub
 
     End Sub
 
