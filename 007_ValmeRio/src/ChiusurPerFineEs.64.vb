@@ -1,14 +1,15 @@
 Partial Friend Class ChiusurPerFineEs
 	Inherits System.Windows.Forms.Form
 	''' <summary>
-	''' Recomputes every row of this workstation's closing table. The derived columns are set first
-	''' and the NULL-to-zero defaults run afterwards, so a NULL input gives a NULL result here that
-	''' is then turned into 0 rather than computed.
+	''' Recomputes every row of this workstation's closing table. NULL totals and donor quotas are
+	''' set to 0 before the derived columns are computed; the other NULL-to-zero defaults run
+	''' afterwards.
 	''' </summary>
 	Private Sub AggiornaSaldiChiusuraEvdarex()
-		' A failing UPDATE is skipped and the next one still runs, so later steps may work on
-		' values an earlier step left unchanged.
+		' A failing UPDATE stops the recompute and the error is raised to the caller.
 		On Error GoTo errAggiornaSaldiChiusuraEvdarex
+		cn.Execute(" UPDATE ChiusuraFE" & NomePc & " SET  OneriTotali=0 WHERE OneriTotali   IS NULL")
+		cn.Execute(" UPDATE ChiusuraFE" & NomePc & " SET  QuotaDonor=0 WHERE QuotaDonor   IS NULL")
 		' No WHERE clause: every row is overwritten, including values typed into the grid for
 		' these columns.
 		cn.Execute("UPDATE ChiusuraFE" & NomePc & " SET DebitoDonor = OneriTotali")
@@ -53,7 +54,7 @@ Partial Friend Class ChiusurPerFineEs
 		cn.Execute(" UPDATE ChiusuraFE" & NomePc & " SET Chiudi=1 WHERE  ProventiDonor>0 And Saldo =0")
 		Exit Sub
 errAggiornaSaldiChiusuraEvdarex:
-		Resume Next
+		Err.Raise(Err.Number, Err.Source, Err.Description)
 	End Sub
 
     ''' <summary>
@@ -161,7 +162,7 @@ errAggiornaSaldiChiusuraEvdarex:
                 .Columns(i).DefaultCellStyle.BackColor = Color.White
             Next
             For i = 14 To 14
-                .Columns(i).DefaultCellStyle.ForeColor = Color.LightYellow
+                .Columns(i).DefaultCellStyle.BackColor = Color.LightYellow
             Next
             For i = 15 To 23
                 .Columns(i).DefaultCellStyle.BackColor = Color.LightYellow
@@ -247,9 +248,9 @@ errAggiornaSaldiChiusuraEvdarex:
         DataGridChiusuraEvdarex.Columns(16).HeaderText = "Saldo Cont." & vbCrLf & "Credito V/Ong"
         DataGridChiusuraEvdarex.Columns(17).HeaderText = "(D)" & vbCrLf & "Saldo C. Proventi NO Donor"
         DataGridChiusuraEvdarex.Columns(18).HeaderText = "(K)" & vbCrLf & "Saldo C/Economico Progetto"
-        DataGridChiusuraEvdarex.Columns(19).HeaderText = "Saldo Proventi Cofin"
+        DataGridChiusuraEvdarex.Columns(19).HeaderText = "Saldo C. Proventi Donor"
         DataGridChiusuraEvdarex.Columns(20).HeaderText = "Saldo Proventi Ong Forfait"
-        DataGridChiusuraEvdarex.Columns(21).HeaderText = "Saldo C. Proventi Donor"
+        DataGridChiusuraEvdarex.Columns(21).HeaderText = "Saldo Proventi Cofin"
         DataGridChiusuraEvdarex.Columns(22).HeaderText = "Saldo C. Prov.Forfait"
         DataGridChiusuraEvdarex.Columns(23).HeaderText = "(E)" & vbCrLf & "Saldo C. Oneri Valorizzati"
         DataGridChiusuraEvdarex.Columns(24).HeaderText = "(H)" & vbCrLf & "Nuovi Oneri Cofin" & vbCrLf & "C"
