@@ -111,9 +111,9 @@ Partial Friend Class ChiusurPerFineEs
         End If
 
         If IsNumeric(Valore) Then
-            ' Dots become commas before CDec, so a value typed with a dot parses where the comma
-            ' is the decimal separator.
-            Valore = Replace(Valore, ".", ",")
+            ' Dots become the current culture's decimal separator before CDec, so a value typed
+            ' with a dot parses where the comma is the decimal separator.
+            Valore = Replace(Valore, ".", System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator)
 
             Valore = CDec(Valore)
         End If
@@ -210,9 +210,11 @@ Partial Friend Class ChiusurPerFineEs
         PosDgvEvdarex = DataGridChiusuraEvdarex.CurrentRow.Index
 
         Exit Sub
-' Any failure during the save is skipped and execution carries on with the next statement.
+' Any failure during the save is shown and the statement is saved, then the edit stops.
 errore:
-        Resume Next
+        MsgBox(Err.Description)
+        Call SalvaInTxtComando(sql)
+        Exit Sub
 
     End Sub
     Private Sub DataGridChiusuraEvdarex_CellEnter(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridChiusuraEvdarex.CellEnter
