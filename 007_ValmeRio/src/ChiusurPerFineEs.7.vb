@@ -416,6 +416,7 @@ L0:
         NomeCol = DataGrid1.Columns(e.ColumnIndex).Name
         ' Only clicks in the "seleziona" column change the selection.
         If LCase(NomeCol) = "seleziona" Then
+            If e.RowIndex < 0 Then Exit Sub
 
             Dim Valore As Integer
 
