@@ -231,8 +231,8 @@ Partial Friend Class ChiusurPerFineEs
         End If
 
 
-        ' From here on every runtime error is skipped, so a failed posting does not stop the loop
-        ' or the deletion of its row.
+        ' From here on every runtime error is skipped, so a failed posting does not stop the loop;
+        ' its row is kept in the work table.
         On Error Resume Next
         iii = 0
         Inizio = 0
@@ -289,6 +289,7 @@ Partial Friend Class ChiusurPerFineEs
         NumX = 0
 
         Do Until rrcd0.EOF = True
+            Err.Clear()
 
 
             C_valuta1 = rrcd0.Fields("IdValuta").Value
@@ -310,10 +311,10 @@ Partial Friend Class ChiusurPerFineEs
                     ' DataFine.
                     TC = F_TassoInforEuroP(At, Month(CDate(DataTransazione.Text)), Year(CDate(DataTransazione.Text)))
                     TC = TC * 100000
-                    ' When IsNothing.IsNt reports no rate, the divisor becomes 1 instead of the
-                    ' empty value, so the division below can run.
+                    ' When IsNothing.IsNt reports no rate, the divisor becomes a scaled rate of 1
+                    ' instead of the empty value, so the division below can run.
                     If IsNothing.IsNt(TC) = True Then
-                        TC = 1
+                        TC = 100000
                     End If
 
                     ' TC was scaled by 100000 above, so the factor cancels out: 1000 units at a
@@ -348,10 +349,10 @@ Partial Friend Class ChiusurPerFineEs
 
             ProgressBar1.Value = PosizioneBarra
 
-            ' Every row reached is deleted from the work table, including rows skipped by the
-            ' empty-amount test above, so a second click cannot post them again and the refreshed
-            ' grid no longer shows them.
-            rrcd0.Delete()
+            ' Every row reached without an error is deleted from the work table, including rows
+            ' skipped by the empty-amount test above, so a second click cannot post them again and
+            ' the refreshed grid no longer shows them.
+            If Err.Number = 0 Then rrcd0.Delete()
             rrcd0.MoveNext()
 
         Loop
@@ -413,6 +414,9 @@ Partial Friend Class ChiusurPerFineEs
         Id_Valuta = 0
         ' Each id is copied only when the cell is not empty; otherwise it stays at the 0 set
         ' above.
+        If IsNothing.IsNt(DGADataGrid1.Rows(PosDgv1).Cells("IDConto").Value) = False Then
+            Id_conto = DGADataGrid1.Rows(PosDgv1).Cells("IDConto").Value
+        End If
         If IsNothing.IsNt(DGADataGrid1.Rows(PosDgv1).Cells("IdSedeAmm").Value) = False Then
             Id_SedeAmm = DGADataGrid1.Rows(PosDgv1).Cells("IdSedeAmm").Value
         End If
