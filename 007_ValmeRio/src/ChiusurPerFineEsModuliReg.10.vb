@@ -11,8 +11,9 @@ Partial Module ChiusurPerFineEsModuliReg
     ''' row, because its balances and short title are read here.
     ''' </summary>
     Sub RegistraCaOng(ByVal C_Comp As Double, C_Amm As Double, C_progetto As Double, C_Valuta1 As Double, C_DebitCaOng As Double, C_CreditCaOng As Double)
-        ' Any error shows its message and execution resumes at the next statement, so the
-        ' remaining lines are still attempted.
+        ' Any error shows its message, discards the pending line and stops the posting, so the
+        ' remaining lines are not attempted and the lines already written are rolled back.
+        Dim TransAperta As Boolean = False
         On Error GoTo ErrorHandler
 
 
@@ -29,6 +30,8 @@ Partial Module ChiusurPerFineEsModuliReg
         'Inizio locali
 
         Tbloutput1 = "select * from partitadoppia where idtransazione =0"
+        cn.BeginTrans()
+        TransAperta = True
         rrcd4.Open(Tbloutput1, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
         ' ora registro le mie poste di questa banca  
@@ -106,20 +109,21 @@ Partial Module ChiusurPerFineEsModuliReg
                 r("importoprelievi").Value = r("europrelievi").Value
             End If
 
-            ' TassoC is computed only on this first line and copied unchanged to the other three
-            ' lines. All four therefore carry the same rate.
-            TassoC = ((r("Darerendiconto").Value + r("AvereRendiconto").Value) / (r("eurodepositi").Value + r("europrelievi").Value))
-            ' Rounded to 6 decimals, e.g. 1.2345678 becomes 1.234568.
-            TassoC = Math.Round(TassoC, 6)
-            r("TassoCambio").Value = TassoC
-
-
             r("IsoValuta").Value = r("IsoValuta").Value
 
             ' The report columns are copied from the final currency amounts, so they must be set
             ' after the swaps and the 1001 override.
             r("Darerendiconto").Value = r("importoDepositi").Value
             r("AvereRendiconto").Value = r("importoprelievi").Value
+
+            ' TassoC is computed only on this first line and copied unchanged to the other three
+            ' lines. All four therefore carry the same rate.
+            If (r("eurodepositi").Value + r("europrelievi").Value) <> 0 Then
+                TassoC = ((r("Darerendiconto").Value + r("AvereRendiconto").Value) / (r("eurodepositi").Value + r("europrelievi").Value))
+                ' Rounded to 6 decimals, e.g. 1.2345678 becomes 1.234568.
+                TassoC = Math.Round(TassoC, 6)
+            End If
+            r("TassoCambio").Value = TassoC
 
             ' This only drops the alias. rrcd4 stays open, and each line is saved through
             ' Cn_rcd1Update before the next AddNew.
@@ -350,14 +354,20 @@ Partial Module ChiusurPerFineEsModuliReg
         ' recordset that is already open.
         TassoC = 0
         rrcd4.Close()
+        cn.CommitTrans()
 
         Exit Sub
 
 ErrorHandler:
         MsgBox(Err.Description)
-        ' Resume Next continues after the failing statement, so a failed line can be followed by
-        ' the rest of the posting.
-        Resume Next
+        ' The pending line is discarded, the lines written by this call are rolled back and the
+        ' posting stops; rrcd4 is closed so that the next call can open it again.
+        If rrcd4.State = ObjectStateEnum.adStateOpen Then
+            If rrcd4.EditMode = EditModeEnum.adEditAdd Then rrcd4.CancelUpdate()
+            rrcd4.Close()
+        End If
+        If TransAperta Then cn.RollbackTrans()
+        Exit Sub
 
     End Sub
 
