@@ -100,7 +100,7 @@ Partial Module ChiusurPerFineEsModuliReg
                     .Fields("importoprelievi").Value = .Fields("europrelievi").Value
                 End If
 
-                importotransazione = (.Fields("Darerendiconto").Value + .Fields("AvereRendiconto").Value) / (.Fields("eurodepositi").Value + .Fields("europrelievi").Value)
+                importotransazione = (.Fields("importoDepositi").Value + .Fields("importoprelievi").Value) / (.Fields("eurodepositi").Value + .Fields("europrelievi").Value)
                 TassoCambio = System.Math.Round(importotransazione, 6)
                 ' The rate is computed on this first row only and reused unchanged on the other
                 ' three rows.
@@ -228,6 +228,7 @@ Partial Module ChiusurPerFineEsModuliReg
                 .Fields("AValuta").Value = 0
                 .Fields("Darerendiconto").Value = 0
                 .Fields("AvereRendiconto").Value = 0
+                .Fields("importoprelievi").Value = 0
 
                 ' This row takes the deposit side, opposite to the first row on the same account.
                 .Fields("importodepositi").Value = tsaldo
