@@ -6,8 +6,9 @@ Partial Module ChiusurPerFineEsModuliReg
     ''' </summary>
     Sub RegistraChiusuraEvdarex(C_Comp As Double, C_Amm As Double, C_progetto As Double, C_Valuta1 As Double)
         Dim Importo As Decimal, Descrizione As String, CPart As Double
-        ' With Resume Next below, an error shows its message and execution goes on at the next
-        ' statement, so one failing row does not stop the others.
+        Dim TransAperta As Boolean = False
+        ' An error shows its message, the pending row is cancelled, the recordset is closed, the
+        ' rows already written are rolled back and the error is passed on to the caller.
         On Error GoTo errori
 
         AggiornaProgressivoPrimaNota(iii)
@@ -20,6 +21,8 @@ Partial Module ChiusurPerFineEsModuliReg
         ' Rows are only appended through this recordset, never read, so the query is just a way to
         ' open partitadoppia for AddNew.
         Tbloutput1 = "select * from partitadoppia where idtransazione =0"
+        cn.BeginTrans()
+        TransAperta = True
         rrcd4.Open(Tbloutput1, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         '2) 	DEBITO VERSO DONOR 	
@@ -31,7 +34,7 @@ Partial Module ChiusurPerFineEsModuliReg
         ' base plus " App.Donor" (10 characters) keeps only " App.".
         Descrizione = Left(Descrizione, 60)
 
-        Importo = rrcd0!DebitoDonor
+        If Not IsDBNull(rrcd0!DebitoDonor) Then Importo = rrcd0!DebitoDonor
         CPart = F_DebitoVDonor
         ' The debt goes in the Depositi columns. The credit and income rows use the Prelievi
         ' columns.
@@ -103,10 +106,10 @@ Partial Module ChiusurPerFineEsModuliReg
             Cn_rcd1Update(rrcd4)
         End If
         '3) 	CREDITO VERSO ONG-PVS 	
-        Importo = rrcd0!CreditoOng
+        If Not IsDBNull(rrcd0!CreditoOng) Then Importo = rrcd0!CreditoOng
         ' Unlike the other two rows, this row takes Descrizione without the " App.Donor" suffix.
         CPart = F_CreditoVONG
-        If Not IsNt(Importo) Then
+        If Not IsNt(Importo) And Not IsDBNull(rrcd0!CreditoOng) Then
             With rrcd4
                 .AddNew()
                 !ImportoDepositi = 0
@@ -168,9 +171,9 @@ Partial Module ChiusurPerFineEsModuliReg
             Cn_rcd1Update(rrcd4)
         End If
         '	8) 	PROVENTI DA APPORTO DONOR	=+descrizione in prima nota	
-        Importo = rrcd0!ProventiDonor
+        If Not IsDBNull(rrcd0!ProventiDonor) Then Importo = rrcd0!ProventiDonor
         CPart = F_ProventiApportoDonor
-        If Not IsNt(Importo) Then
+        If Not IsNt(Importo) And Not IsDBNull(rrcd0!ProventiDonor) Then
             With rrcd4
                 .AddNew()
 
@@ -233,11 +236,18 @@ Partial Module ChiusurPerFineEsModuliReg
         End If
 
         rrcd4.Close()
+        cn.CommitTrans()
         ' Exit Sub keeps the normal path from falling into the error handler.
         Exit Sub
 errori:
         MsgBox(Err.Description)
-        Resume Next
+        Dim ErrNum As Integer = Err.Number, ErrSrc As String = Err.Source, ErrDesc As String = Err.Description
+        If rrcd4.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            If rrcd4.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
+            rrcd4.Close()
+        End If
+        If TransAperta Then cn.RollbackTrans()
+        Err.Raise(ErrNum, ErrSrc, ErrDesc)
 
     End Sub
 
