@@ -173,10 +173,14 @@ Partial Module ChiusurPerFineEsModuliReg
         ' The local ledger is updated only after both lines are saved.
         P_AggiornaLoco(iii, Id_SedeGlobale)
         Exit Sub
-' Resume Next continues with the statement after the one that failed. The remaining saves, the
-' Close and P_AggiornaLoco still run after the message.
+' After the message the routine stops. The remaining saves and P_AggiornaLoco do not run; a line
+' not yet saved is dropped and rrcd4 is closed, so the caller can open it again for the next row.
 ERR_ID1:
         MsgBox(Err.Description)
-        Resume Next
+        If rrcd4.State = ADODB.ObjectStateEnum.adStateOpen Then
+            If rrcd4.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
+            rrcd4.Close()
+        End If
+        Exit Sub
     End Sub
 End Module
