@@ -27,11 +27,13 @@ Partial Module ChiusurPerFineEsModuliReg
 
 		sql = sql & vbCrLf & " And  idprogettorendiconto  = " & DataGridC_Trasf.Rows(C_rig).Cells("idprogetto").Value
 		' Between includes both ends, from the fiscal-year start to the closing date on the form.
+		If Not IsDate(ValmeRio.ChiusurPerFineEs.DataFine.Text) Then Exit Sub
 		sql = sql & vbCrLf & " And datatransazione between " & StringaData(Id_DataEsercizio) & " And " & StringaData(CDate(ValmeRio.ChiusurPerFineEs.DataFine.Text))
 
 		sql = sql & vbCrLf & " GROUP BY idValuta,idsedecompetenza,idsedeamm"
 
 		rrcd1.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+		If rrcd1.State = ObjectStateEnum.adStateClosed Then Exit Sub
 		Do While Not rrcd1.EOF
 
 			' A group whose euro sum is null posts nothing and gets no link row.
