@@ -130,9 +130,9 @@ Partial Module ChiusurPerFineEsModuliReg
 
                 rrcd4("IdGruppo").Value = Conto_Collegato(rrcd4("idconto").Value)
 erre99:
-                ' On Error Resume Next stays in force for the rest of this branch, including the
-                ' Open and Update calls of later groups, because the loop never sets the errori
-                ' handler again. Errors from here on are skipped without a message.
+                ' On Error Resume Next covers only the field assignments below. The errori handler
+                ' is set again before each Update, so later Open and Update calls still report
+                ' their errors.
                 On Error Resume Next
                 rrcd4("DValuta").Value = 0
                 rrcd4("AValuta").Value = 0
@@ -152,6 +152,7 @@ erre99:
                 rrcd4("Darerendiconto").Value = 0
                 rrcd4("AvereRendiconto").Value = 0
 
+                On Error GoTo errori
                 rrcd4.Update()
 
                 rrcd4.AddNew()
@@ -215,6 +216,7 @@ erre991:
                 rrcd4("Darerendiconto").Value = 0
                 rrcd4("AvereRendiconto").Value = 0
 
+                On Error GoTo errori
                 rrcd4.Update()
 
 
@@ -294,6 +296,7 @@ erre992:
                 rrcd4("Darerendiconto").Value = 0
                 rrcd4("AvereRendiconto").Value = 0
 
+                On Error GoTo errori
                 rrcd4.Update()
 
                 rrcd4.AddNew()
@@ -351,13 +354,13 @@ erre993:
                 rrcd4("Darerendiconto").Value = 0
                 rrcd4("AvereRendiconto").Value = 0
 
+                On Error GoTo errori
                 rrcd4.Update()
 
                 ' The cursor advances before the link row is written. The link only uses N_Trans1
                 ' and N_Trans2, which are already captured, so this order does not change it.
                 rrcd2.MoveNext()
 
-                rrcd4.Close()
                 rrcd4.Close()
                 P_AggiornaLoco(iii, Id_SedeGlobale)
 
@@ -497,6 +500,7 @@ erre4:
                 rrcd4("Darerendiconto").Value = 0
                 rrcd4("AvereRendiconto").Value = 0
 
+                On Error GoTo errori
                 rrcd4.Update()
 
                 rrcd4.AddNew()
@@ -559,6 +563,7 @@ erre5:
                 rrcd4("Darerendiconto").Value = 0
                 rrcd4("AvereRendiconto").Value = 0
 
+                On Error GoTo errori
                 rrcd4.Update()
 
                 rrcd4.Close()
@@ -629,6 +634,7 @@ erre6:
                 rrcd4("Darerendiconto").Value = 0
                 rrcd4("AvereRendiconto").Value = 0
 
+                On Error GoTo errori
                 rrcd4.Update()
 
                 rrcd4.AddNew()
@@ -688,6 +694,7 @@ erre7:
                 rrcd4("Darerendiconto").Value = 0
                 rrcd4("AvereRendiconto").Value = 0
 
+                On Error GoTo errori
                 rrcd4.Update()
 
                 rrcd2.MoveNext()
@@ -730,16 +737,23 @@ erre7:
             Loop
         End If
 
+uscita:
         On Error Resume Next
         ' rrcd2 is closed even when the cap stopped the loop early; the remaining groups are left
         ' unread.
         rrcd2.Close()
+        ' A row left pending by an error is dropped first, because Close refuses a pending row
+        ' and the next project's call could not open the recordset again.
+        rrcd4.CancelUpdate()
+        rrcd4.Close()
+        rrcd10.CancelUpdate()
+        rrcd10.Close()
         Exit Sub
-' The handler shows the message, and Resume Next continues with the statement after the failing
-' one, so posting goes on after an error reported here.
+' The handler shows the message, and Resume uscita goes to the closing steps above, so posting
+' stops after an error reported here.
 errori:
         MsgBox(Err.Description)
-        Resume Next
+        Resume uscita
     End Sub
 
 End Module
