@@ -7,6 +7,8 @@ Partial Module ChiusurPerFineEsModuliReg
         sql = "select * from PartitaDoppia where idtransazione =0"
         rrcd4.Open(sql, cn, 1, 2)
         Dim ProgressivoTrans As Double
+        cn.BeginTrans()
+        Try
         AggiornaProgressivoPrimaNotaserie(ProgressivoTrans)
         ' N_regI is set only on the first call, while N_RegF moves on every call, so together they
         ' span the transaction numbers taken across all rows posted.
@@ -116,7 +118,14 @@ Partial Module ChiusurPerFineEsModuliReg
         End If
 
         rrcd4.Update()
-        rrcd4.Close()
+            cn.CommitTrans()
+        Catch
+            If rrcd4.EditMode <> 0 Then rrcd4.CancelUpdate()
+            cn.RollbackTrans()
+            Throw
+        Finally
+            rrcd4.Close()
+        End Try
         P_AggiornaLoco(ProgressivoTrans, Id_SedeGlobale)
 
     End Sub
