@@ -16,6 +16,7 @@ Partial Module ChiusurPerFineEsModuliReg
 		Dim DataSer0 As String
 
 		Dim i As Date
+		Dim TransAperta As Boolean = False
 
 		' Both lines of this transaction share iii, so both sides post under one number.
 		AggiornaProgressivoPrimaNota(iii)
@@ -32,6 +33,8 @@ Partial Module ChiusurPerFineEsModuliReg
         ' The recordset is opened only to append rows with AddNew. The keyset cursor and
         ' pessimistic lock allow writes.
         Tbloutput1 = "select * from partitadoppia where idtransazione =0"
+        cn.BeginTrans()
+        TransAperta = True
         rrcd4.Open(Tbloutput1, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         With rrcd4
@@ -212,6 +215,7 @@ Partial Module ChiusurPerFineEsModuliReg
         ' starts from these balances.
         If RadioB2.Checked Or RadioB3.Checked Then
             'alllora non fa inversione e quindi non registra nulla e basta
+            cn.CommitTrans()
             Exit Sub
 
         End If
@@ -409,14 +413,21 @@ Partial Module ChiusurPerFineEsModuliReg
         ' This updates loco for the reversal's number, as was done above for the first
         ' transaction.
         P_AggiornaLoco(iii, Identificasede.Id_SedeGlobale)
+        cn.CommitTrans()
 
         ' Exit Sub keeps normal completion from falling into errorHandler.
         Exit Sub
-' Any error shows its message and execution continues at the statement after the failing one. The
-' remaining rows of both transactions can therefore still be written after a failure.
+' Any error shows its message, stops the posting, closes rrcd4, rolls back every row this call
+' wrote and passes the error on to the caller, so no partial transaction is left.
 errorHandler:
+        Dim exErr As Exception = Err.GetException()
         MsgBox(Err.Description)
-        Resume Next
+        If rrcd4.State = ADODB.ObjectStateEnum.adStateOpen Then
+            If rrcd4.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
+            rrcd4.Close()
+        End If
+        If TransAperta Then cn.RollbackTrans()
+        Throw exErr
         
     End Sub
 
