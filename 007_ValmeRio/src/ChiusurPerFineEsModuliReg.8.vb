@@ -8,6 +8,7 @@ Partial Module ChiusurPerFineEsModuliReg
     ''' share the transaction number iii, which makes them one transaction.
     ''' </summary>
     Public Sub RegistraEstCrIntroiti(ByVal C_Comp As Double, ByVal C_progetto As Double, ByVal C_valuta1 As Double, ByVal CheckIntroiti As Object)
+        Dim TransAperta As Boolean = False
         On Error GoTo lbl_errore
         ErrorHandling.AggiornaProgressivoPrimaNota(iii)
         ChiusurPerFineEs.NumRegRisc.Text = iii
@@ -26,6 +27,8 @@ Partial Module ChiusurPerFineEsModuliReg
 
         ' This recordset is used only to append rows. Its existing rows are never read.
         Tbloutput1 = "select * from partitadoppia where " & "idtransazione " & "=0"
+        cn.BeginTrans()
+        TransAperta = True
         rrcd4.Open(Tbloutput1, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         Dim Saldoo, SaldoE, Saldo, Saldoe2 As Double
 
@@ -328,14 +331,21 @@ Partial Module ChiusurPerFineEsModuliReg
             Cn_rcd1Update(rrcd4)
         End If
         rrcd4.Close()
+        cn.CommitTrans()
+        TransAperta = False
         ' This runs after the recordset is closed and receives the same transaction number shared
         ' by all rows.
         P_AggiornaLoco(iii, Id_SedeGlobale)
         Exit Sub
-' Resume Next carries on with the statement after the one that failed, so a failing row shows its
-' message and the remaining rows are still attempted.
+' On any failure the message is shown, the pending row is cancelled and every row written by this
+' call is rolled back, so no partial transaction is left.
 lbl_errore: MsgBox(Err.Description)
-        Resume Next
+        If rrcd4.State = ObjectStateEnum.adStateOpen Then
+            If rrcd4.EditMode = EditModeEnum.adEditAdd Then rrcd4.CancelUpdate()
+            rrcd4.Close()
+        End If
+        If TransAperta Then cn.RollbackTrans()
+        Exit Sub
 
     End Sub
 
