@@ -12,6 +12,9 @@ Partial Module ChiusurPerFineEsModuliReg
         If IsNothing.IsNt(C_Conto) Then Exit Sub
         If IsNothing.IsNt(C_Progetto1) Then Exit Sub
         If IsNothing.IsNt(C_Valuta1) Then Exit Sub
+        Dim TransAperta As Boolean = False
+        Dim ErrNum As Integer
+        Dim ErrDesc As String = ""
         On Error GoTo dfgh
 
         ' Both rows share the number returned in iii. N_TransRR1 keeps the first number of a run,
@@ -22,6 +25,8 @@ Partial Module ChiusurPerFineEsModuliReg
         N_TransRR2 = iii
         ' The recordset only serves AddNew here; the rows this filter selects are never read.
         Tbloutput1 = "select * from partitadoppia where idtransazione =0"
+        cn.BeginTrans()
+        TransAperta = True
         rrcd4.Open(Tbloutput1, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
 
@@ -237,16 +242,28 @@ Partial Module ChiusurPerFineEsModuliReg
         rrcd4.Update()
 
         rrcd4.Close()
+        cn.CommitTrans()
+        TransAperta = False
         ' This runs after both rows are saved, with the same transaction number and branch.
         P_AggiornaLoco(iii, Identificasede.Id_SedeGlobale)
         Exit Sub
 
 dfgh:
 
-        ' The error is shown and execution resumes at the next statement, so the remaining steps
-        ' still run.
-        MsgBox(Err.Description)
-        Resume Next
+        ' The error is shown, any pending rows are discarded and the error is passed to the caller.
+        ErrNum = Err.Number
+        ErrDesc = Err.Description
+        MsgBox(ErrDesc)
+        Resume dfghFine
+dfghFine:
+        On Error Resume Next
+        If rrcd4.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            If rrcd4.EditMode = ADODB.EditModeEnum.adEditAdd Then rrcd4.CancelUpdate()
+            rrcd4.Close()
+        End If
+        If TransAperta Then cn.RollbackTrans()
+        On Error GoTo 0
+        Err.Raise(ErrNum, , ErrDesc)
 
 
     End Sub
