@@ -78,8 +78,13 @@ Partial Module ChiusurPerFineEsModuliReg
             !EuroDepositi = Euro
             !EuroPrelievi = 0
 
-            !Dvaluta = 0
+            !Dvaluta = DValuta
             !Avaluta = 0
+
+            If !Dvaluta < 0 Then
+                !Avaluta = !Dvaluta * -1
+                !Dvaluta = 0
+            End If
 
 
             ' A negative amount moves to the opposite side as a positive value. For example, Euro
