@@ -225,7 +225,7 @@ EndImpostaStruttura:
 
             For i = 1 To .Columns.Count - 1
                 .Columns(i).DefaultCellStyle.BackColor = Color.LightYellow
-                .Columns(i).ReadOnly = False
+                .Columns(i).ReadOnly = True
 
             Next
             .Refresh()
