@@ -162,7 +162,7 @@ Partial Friend Class ChiusurPerFineEs
             DataFine.Focus() : Exit Sub
 
         End If
-        If Not ControllaDate(DataTransazione.Text, DataTransazione.Text, 0, 0) Then
+        If Not ControllaDate(DataTransazione.Text, DataFine.Text, 0, 0) Then
             Errore = True : DataFine.Focus() : Exit Sub
         End If
         If MsgBox(S_Sicuro(), MsgBoxStyle.Question + MsgBoxStyle.YesNo) = MsgBoxResult.No Then Exit Sub
@@ -208,7 +208,7 @@ Partial Friend Class ChiusurPerFineEs
 
         End If
 
-        If Not ControllaDate(DataTransazione.Text, DataTransazione.Text, 0, 0) Then
+        If Not ControllaDate(DataTransazione.Text, DataFine.Text, 0, 0) Then
             Errore = True : DataFine.Focus() : Exit Sub
         End If
 
@@ -266,7 +266,7 @@ Partial Friend Class ChiusurPerFineEs
             MsgBox(S_WrongDate)
             DataFine.Focus() : Exit Sub
         End If
-        If Not ControllaDate(DataTransazione.Text, DataTransazione.Text, 0, 0) Then
+        If Not ControllaDate(DataTransazione.Text, DataFine.Text, 0, 0) Then
             Errore = True : DataFine.Focus() : Exit Sub
         End If
 
@@ -320,7 +320,7 @@ Partial Friend Class ChiusurPerFineEs
 
         End If
 
-        If Not ControllaDate(DataTransazione.Text, DataTransazione.Text, 0, 0) Then
+        If Not ControllaDate(DataTransazione.Text, DataFine.Text, 0, 0) Then
             Errore = True : DataFine.Focus() : Exit Sub
         End If
 
@@ -360,41 +360,50 @@ Partial Friend Class ChiusurPerFineEs
 
         While rrcd0.EOF = False
 
-            ' From here on, a runtime error in this procedure moves on to the next statement
-            ' instead of stopping the loop over the flagged rows.
+            ' From here on, a runtime error while reading a row's branch or currency or settling
+            ' it stops the loop over the flagged rows; other errors move on to the next statement.
+            ' An amount that cannot be read, such as a NULL one, stays at 0 rather than keeping
+            ' the previous row's.
             On Error Resume Next
+            ChiusurPerFineEsModuliReg.Importo = 0
+            ChiusurPerFineEsModuliReg.Euro = 0
+            ChiusurPerFineEsModuliReg.DValuta = 0
             ' The net amount is withdrawals minus deposits. Example: 150 withdrawn and 100
             ' deposited give 50.
             ChiusurPerFineEsModuliReg.Importo = rrcd0.Fields("importoprelievi").Value - rrcd0.Fields("importodepositi").Value
             ChiusurPerFineEsModuliReg.Euro = rrcd0.Fields("europrelievi").Value - rrcd0.Fields("eurodepositi").Value
             ChiusurPerFineEsModuliReg.DValuta = rrcd0.Fields("AValuta").Value - rrcd0.Fields("DValuta").Value
+            Err.Clear()
 
             ' This is reset before each row, so a count left by the previous row is not shown for
             ' this one.
             nr_recordCPO = 0
             Dim IdSedeCompetenza As Double = rrcd0.Fields("IdSedeCompetenza").Value
             Dim IdValuta As Double = rrcd0.Fields("IdValuta").Value
+            If Err.Number <> 0 Then Exit While
             Tbloutput1 = "select * from partitadoppia where idtransazione =0"
             rrcd4.Open(Tbloutput1, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+            Err.Clear()
             ' Rows whose Euro difference is empty for IsNt are skipped and not settled.
             If IsNothing.IsNt(ChiusurPerFineEsModuliReg.Euro) = False Then
                 Estingui(IdSedeCompetenza, IdSedeCompetenza, ChiusurPerFineEsModuliReg.Importo, ChiusurPerFineEsModuliReg.Euro, ChiusurPerFineEsModuliReg.DValuta, DataFine.Text, DataTransazione.Text, DescrizioneCPO.Text, Me.Name, nr_recordCPO, CBool(Check2CPO.CheckState), Inizio, Fine)
             End If
+            If Err.Number <> 0 Then Exit While
 
             Nr_RecordTCPO.Text = nr_recordCPO
-            ' The bar wraps to 0 instead of reaching Maximum. Example: 3 rows give a step of
-            ' 33.33, so the positions are 33.33, 66.67 and then 0 for the last row, because 100 is
-            ' not below 100.
+            ' The bar stops at Maximum on the last row. Example: 3 rows give a step of
+            ' 33.33, so the positions are 33.33, 66.67 and then Maximum for the last row, because
+            ' 100 is not below 100.
             If PosizioneBarra + PassiBarra < ProgressBar1.Maximum = True Then
                 PosizioneBarra += PassiBarra
             Else
-                PosizioneBarra = 0
+                PosizioneBarra = ProgressBar1.Maximum
             End If
             ' The Decimal position is converted to Integer on assignment, so 33.33 shows as 33.
             ProgressBar1.Value = PosizioneBarra
             rrcd0.MoveNext()
         End While
-        MsgBox("Numeri di registrazione da " & Inizio & " a " & Fine)
+        If Err.Number <> 0 Then MsgBox(Err.Description) Else MsgBox("Numeri di registrazione da " & Inizio & " a " & Fine)
         ProgressBar1.Visible = False
         Close_rrcd()
         ' This runs after the recordsets are closed and uses the range collected over all rows.
