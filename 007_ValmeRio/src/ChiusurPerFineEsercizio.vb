@@ -46,6 +46,7 @@ Partial Friend Class ChiusurPerFineEs
         Me.T_ContoOneriOng.Text = CaricaValoriControlli.CaricaValore("conti", "ContoReport+' '+Nomeconto", "IdConto", C_CreditOaOng)
 
         C_CreditCaOng = F_ProgettiCreditiOng()
+        C_DebitCaOng = F_IdContoTransitorioE()
 
         Me.DebitCaOng.Text = CaricaValoriControlli.CaricaValore("conti", "ContoReport+' '+Nomeconto", "IdConto", C_DebitCaOng)
         Me.CreditCaOng.Text = CaricaValoriControlli.CaricaValore("conti", "ContoReport+' '+Nomeconto", "IdConto", C_CreditCaOng)
@@ -57,8 +58,8 @@ Partial Friend Class ChiusurPerFineEs
         Me.DCOr.Text = ""
         Me.DCOr.Text = CaricaValoriControlli.CaricaValore("Valute", "descrizione", "ID", C_ValutaOr)
 
-        ' C_DebitCaOng is set after DebitCaOng has already been filled, so the box shows the value
-        ' held before this pass.
+        ' C_DebitCaOng is also set before DebitCaOng is filled, so the box shows the account of
+        ' this pass.
         C_DebitCaOng = F_IdContoTransitorioE()
 
 
