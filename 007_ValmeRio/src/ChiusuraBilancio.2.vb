@@ -49,7 +49,7 @@ Partial Friend Class ChiusuraBilancio
 
         ' BETWEEN includes both ends, so postings dated on either boundary are counted.
         TblInput = TblInput & " WHERE DataTransazione between "
-        TblInput = TblInput & StringaData(CDate(DataInizioPeriodo.Text))
+        TblInput = TblInput & StringaData(DateStart)
 
         TblInput = TblInput & " and "
         TblInput = TblInput & StringaData(CDate(DataDefinitiva.Text))
