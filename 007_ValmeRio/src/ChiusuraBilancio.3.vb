@@ -169,9 +169,6 @@ L0:
 
     Private Sub Button15_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Button15.Click
 
-        Me.Cursor = System.Windows.Forms.Cursors.AppStarting
-        Me.Enabled = False
-
         If IsNt(F_ContoAvanzoEsercizioE) Then
             MsgBox(S_MissContiTabBase)
             Exit Sub
@@ -206,6 +203,9 @@ L0:
         End If
 
 
+        Me.Cursor = System.Windows.Forms.Cursors.AppStarting
+        Me.Enabled = False
+
         On Error Resume Next
 
         ' Closings are computed before openings. Under Resume Next, a failure in Calcola_Chiusure
@@ -233,19 +233,6 @@ L0:
         Apri_SCTemp()
 
         On Error Resume Next
-        ' This runs before the check on chiusura further down, so entries are marked definito even
-        ' when chiusura turns out to be empty and the sub exits.
-        TblInput = "UPDATE "
-        TblInput = TblInput & " partitadoppia "
-        TblInput = TblInput & " SET definito = 1"
-        ' DateSerial rolls a day past month end into the next month or year, so ADATA4 is always
-        ' the day after the closing date. With the strict "<" below, entries at any time on the
-        ' closing date itself are marked definito.
-        Dim ADATA4 As Date = DateSerial(Year(CDate(DataDefinitiva.Text)), Month(CDate(DataDefinitiva.Text)), Day(CDate(DataDefinitiva.Text)) + 1)
-        ' The literal is built from numeric year, month and day parts, so it does not depend on
-        ' the client's regional date format. Month and day are not zero-padded.
-        TblInput = TblInput & " WHERE (DataTransazione < CONVERT(DATETIME,  '" & Year(ADATA4) & "-" & Month(ADATA4) & "-" & Day(ADATA4) & "',102))"
-        EseguiSqlComm(TblInput)
 
 
         ' A failure in this update jumps to L0, which is the very next step, so the rest of the
@@ -265,18 +252,33 @@ L0:
         ProgressBar1.Value = 0
         ProgressBar2.Value = 0
         TblInput = "chiusura"
-        On Error GoTo L1
+        On Error GoTo L2
 L1:
         rrcd0.Open(TblInput, cn_temp, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If rrcd0.EOF Then
             MsgBox(S_NoRcd)
             rrcd0.Close()
+            Me.Enabled = True
+            Me.Cursor = System.Windows.Forms.Cursors.Default
             Exit Sub
         Else
             rrcd0.Close()
         End If
 
         On Error Resume Next
+        ' This runs only after the check on chiusura above, so entries are not marked definito
+        ' when chiusura is empty or cannot be opened.
+        TblInput = "UPDATE "
+        TblInput = TblInput & " partitadoppia "
+        TblInput = TblInput & " SET definito = 1"
+        ' DateSerial rolls a day past month end into the next month or year, so ADATA4 is always
+        ' the day after the closing date. With the strict "<" below, entries at any time on the
+        ' closing date itself are marked definito.
+        Dim ADATA4 As Date = DateSerial(Year(CDate(DataDefinitiva.Text)), Month(CDate(DataDefinitiva.Text)), Day(CDate(DataDefinitiva.Text)) + 1)
+        ' The literal is built from numeric year, month and day parts, so it does not depend on
+        ' the client's regional date format. Month and day are not zero-padded.
+        TblInput = TblInput & " WHERE (DataTransazione < CONVERT(DATETIME,  '" & Year(ADATA4) & "-" & Month(ADATA4) & "-" & Day(ADATA4) & "',102))"
+        EseguiSqlComm(TblInput)
 
         ' Both update passes start with the counters at zero. The temp connection is closed and
         ' reopened between them.
@@ -322,6 +324,11 @@ L1:
         Me.Enabled = True
         ProgressBar1.Visible = False
         ProgressBar2.Visible = False
+        Me.Cursor = System.Windows.Forms.Cursors.Default
+        Exit Sub
+L2:
+        MsgBox(Err.Description)
+        Me.Enabled = True
         Me.Cursor = System.Windows.Forms.Cursors.Default
     End Sub
     ''' <summary>
