@@ -384,8 +384,8 @@ Partial Friend Class ChiusuraBilancio
 
                     .MoveNext()
                 End While
-                .Close()
             End If
+            .Close()
         End With
 
 
@@ -427,8 +427,8 @@ Partial Friend Class ChiusuraBilancio
 
                     .MoveNext()
                 End While
-                .Close()
             End If
+            .Close()
         End With
 
 
@@ -470,8 +470,8 @@ Partial Friend Class ChiusuraBilancio
 
                     .MoveNext()
                 End While
-                .Close()
             End If
+            .Close()
         End With
 
 
