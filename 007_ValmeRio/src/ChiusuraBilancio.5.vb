@@ -36,8 +36,9 @@ Partial Class ChiusuraBilancio
 
             TblOutput = "select * from partitadoppia where idtransazione =0"
             rrcd4.Open(TblOutput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-            ' From here on, any error shows its message and resumes at the next statement. A
-            ' failed field assignment does not stop the loop, so the posting is still added.
+            ' From here on, an error in the loop shows its message, discards the pending posting
+            ' and rolls back every posting written by this routine.
+            cn.BeginTrans()
             On Error GoTo ERR_1
             Do While rrcd0.EOF = False
                 If Not IsNt(rrcd0("Euro").Value) Then
@@ -81,7 +82,7 @@ Partial Class ChiusuraBilancio
                     End If
                     ' The DValuta sign is handled separately from the Euro sign, so the two can
                     ' land on opposite sides.
-                    If rrcd0.Fields("DValuta").Value < 0 Then
+                    If IsNumeric(rrcd0.Fields("DValuta").Value) AndAlso rrcd0.Fields("DValuta").Value < 0 Then
                         rrcd4.Fields("DValuta").Value = 0
                         rrcd4.Fields("AValuta").Value = rrcd0.Fields("DValuta").Value * (-1)
                     End If
@@ -96,7 +97,7 @@ Partial Class ChiusuraBilancio
                         rrcd4.Fields("europrelievi").Value = 0
 
                     End If
-                    If rrcd0.Fields("DValuta").Value > 0 Then
+                    If IsNumeric(rrcd0.Fields("DValuta").Value) AndAlso rrcd0.Fields("DValuta").Value > 0 Then
                         rrcd4.Fields("DValuta").Value = rrcd0.Fields("DValuta").Value
                         rrcd4.Fields("AValuta").Value = 0
                     End If
@@ -155,7 +156,7 @@ Partial Class ChiusuraBilancio
                         rrcd4.Fields("europrelievi").Value = 0
 
                     End If
-                    If rrcd0.Fields("DValuta").Value < 0 Then
+                    If IsNumeric(rrcd0.Fields("DValuta").Value) AndAlso rrcd0.Fields("DValuta").Value < 0 Then
                         rrcd4.Fields("DValuta").Value = rrcd0.Fields("DValuta").Value * (-1)
                         rrcd4.Fields("AValuta").Value = 0
                     End If
@@ -170,7 +171,7 @@ Partial Class ChiusuraBilancio
                         rrcd4.Fields("europrelievi").Value = rrcd0.Fields("Euro").Value
 
                     End If
-                    If rrcd0.Fields("DValuta").Value > 0 Then
+                    If IsNumeric(rrcd0.Fields("DValuta").Value) AndAlso rrcd0.Fields("DValuta").Value > 0 Then
                         rrcd4.Fields("DValuta").Value = 0
                         rrcd4.Fields("AValuta").Value = rrcd0.Fields("DValuta").Value
                     End If
@@ -205,6 +206,7 @@ Partial Class ChiusuraBilancio
                 End If
                 rrcd0.MoveNext()
             Loop
+            cn.CommitTrans()
             rrcd4.Close()
 
             Call Close_rrcd()
@@ -215,6 +217,13 @@ Partial Class ChiusuraBilancio
             Exit Sub
 ERR_1:
             MsgBox(Err.Description)
+            If rrcd4.State = ADODB.ObjectStateEnum.adStateOpen Then
+                If rrcd4.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
+                cn.RollbackTrans()
+                rrcd4.Close()
+                Call Close_rrcd()
+                Exit Sub
+            End If
             Resume Next
         End If
 
