@@ -26,7 +26,7 @@ Partial Friend Class ChiusuraBilancio
             ' Contatore is the base of the total shown as "df di NumContatori". Each phase adds
             ' its row count. With Contatore 500, 40 closing rows and 25 opening rows, the total
             ' shows 540 and then 565.
-            NumContatori = .Fields("Contatore").Value
+            If Not IsDBNull(.Fields("Contatore").Value) Then NumContatori = .Fields("Contatore").Value
             ' The close date is stored before any entry is posted.
             .Fields("Iddate").Value = CDate(DataDefinitiva.Text)
             .Update()
@@ -60,7 +60,7 @@ Partial Friend Class ChiusuraBilancio
         Do While Not rrcd0.EOF
             ' A row is skipped only when both importo and Euro are non-numeric or zero. A skipped
             ' row still advances the progress bar and is still counted in NumContatori.
-            If (Not IsNumeric(rrcd0.Fields("importo").Value) Or rrcd0.Fields("importo").Value = 0) And (Not IsNumeric(rrcd0.Fields("Euro").Value) Or rrcd0.Fields("Euro").Value = 0) Then
+            If (Not IsNumeric(rrcd0.Fields("importo").Value) OrElse rrcd0.Fields("importo").Value = 0) And (Not IsNumeric(rrcd0.Fields("Euro").Value) OrElse rrcd0.Fields("Euro").Value = 0) Then
 
             Else
                 'Definizione numero di transazione
@@ -255,7 +255,7 @@ Partial Friend Class ChiusuraBilancio
             ' DateSerial rolls over month and year, so a close date of 31 December gives 1 January
             ' of the next year. The date text is parsed with the current culture.
             I = DateSerial(Year(DataDefinitiva.Text), Month(DataDefinitiva.Text), Day(DataDefinitiva.Text) + 1)
-            If (Not IsNumeric(rrcd0.Fields("importo").Value) Or rrcd0.Fields("importo").Value = 0) And (Not IsNumeric(rrcd0.Fields("Euro").Value) Or rrcd0.Fields("Euro").Value = 0) Then
+            If (Not IsNumeric(rrcd0.Fields("importo").Value) OrElse rrcd0.Fields("importo").Value = 0) And (Not IsNumeric(rrcd0.Fields("Euro").Value) OrElse rrcd0.Fields("Euro").Value = 0) Then
 
             Else
 
