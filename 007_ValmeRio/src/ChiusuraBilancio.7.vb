@@ -54,6 +54,7 @@ Partial Friend Class ChiusuraBilancio
         ' With a single row the bar starts at half.
         If Passi1 = 1 Then
             ProgressBar1.Value = CInt(ProgressBar1.Maximum / 2)
+            Passi1 = ProgressBar1.Maximum
 
         Else
             ProgressBar1.Value = CInt(ProgressBar1.Maximum / Passi1)
@@ -81,8 +82,8 @@ Partial Friend Class ChiusuraBilancio
             NrFine = Maxserie
             Contatore.Text = Maxserie
             Contatore.Refresh()
-            ' From here on, any error resumes at the following statement, so the loop keeps going
-            ' instead of stopping.
+            ' Up to the second Update, an error discards both entries of the pair and stops the run.
+            cn.BeginTrans()
             On Error GoTo ErrorHandler
             'riporto i dati del partitario
             rrcd4.AddNew()
@@ -107,7 +108,7 @@ Partial Friend Class ChiusuraBilancio
             rrcd4.Fields("Spunta").Value = -1
             rrcd4.Fields("Definito").Value = -1
 
-            If rrcd0.Fields("Euro").Value > 0 Then
+            If rrcd0.Fields("Euro").Value > 0 OrElse (rrcd0.Fields("Euro").Value = 0 AndAlso rrcd0.Fields("importo").Value > 0) Then
                 rrcd4.Fields("importodepositi").Value = rrcd0.Fields("importo").Value
                 rrcd4.Fields("importoprelievi").Value = 0
                 rrcd4.Fields("eurodepositi").Value = rrcd0.Fields("Euro").Value
@@ -122,8 +123,8 @@ Partial Friend Class ChiusuraBilancio
 
             ' A negative balance goes to the withdrawal columns with its sign flipped, so both
             ' columns always hold positive figures. For example, Euro -250 becomes europrelievi
-            ' 250. A zero Euro matches neither branch.
-            If rrcd0.Fields("Euro").Value < 0 Then
+            ' 250. A zero Euro follows the sign of importo.
+            If rrcd0.Fields("Euro").Value < 0 OrElse (rrcd0.Fields("Euro").Value = 0 AndAlso rrcd0.Fields("importo").Value < 0) Then
                 rrcd4.Fields("importodepositi").Value = 0
                 rrcd4.Fields("importoprelievi").Value = rrcd0.Fields("importo").Value * -1
                 rrcd4.Fields("eurodepositi").Value = 0
@@ -176,7 +177,7 @@ Partial Friend Class ChiusuraBilancio
             rrcd4.Fields("IdValuta").Value = rrcd0.Fields("IdValuta").Value
 
 
-            If rrcd0.Fields("Euro").Value > 0 Then
+            If rrcd0.Fields("Euro").Value > 0 OrElse (rrcd0.Fields("Euro").Value = 0 AndAlso rrcd0.Fields("importo").Value > 0) Then
                 rrcd4.Fields("importodepositi").Value = 0
                 rrcd4.Fields("importoprelievi").Value = rrcd0.Fields("importo").Value
                 rrcd4.Fields("eurodepositi").Value = 0
@@ -189,7 +190,7 @@ Partial Friend Class ChiusuraBilancio
 
             End If
 
-            If rrcd0.Fields("Euro").Value < 0 Then
+            If rrcd0.Fields("Euro").Value < 0 OrElse (rrcd0.Fields("Euro").Value = 0 AndAlso rrcd0.Fields("importo").Value < 0) Then
                 rrcd4.Fields("importodepositi").Value = rrcd0.Fields("importo").Value * -1
                 rrcd4.Fields("importoprelievi").Value = 0
                 rrcd4.Fields("eurodepositi").Value = rrcd0.Fields("Euro").Value * -1
@@ -221,6 +222,8 @@ Partial Friend Class ChiusuraBilancio
             rrcd4.Fields("TassoCambio").Value = 1 / F_TassoRendiconto(StringaValuta(rrcd4.Fields("IdValuta").Value), rrcd4.Fields("DataReport").Value, rrcd4.Fields("idprogettorendiconto").Value)
 
             rrcd4.Update()
+            cn.CommitTrans()
+            On Error GoTo 0
 
 Prossimo:
             If Passo_attuale1 + Passi1 < ProgressBar1.Maximum Then
@@ -244,6 +247,9 @@ Prossimo:
 
 ErrorHandler:
 
-        Resume Next
+        MsgBox(Err.Description)
+        If rrcd4.EditMode <> EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
+        cn.RollbackTrans()
+        Close_rrcd()
     End Sub
 End Class
