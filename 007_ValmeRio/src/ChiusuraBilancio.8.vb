@@ -143,9 +143,9 @@ Partial Friend Class ChiusuraBilancio
 
             TblOutput = "select * from BilancioRiassuntoDettagliato "
             TblOutput = TblOutput & " where idconto = " & rrcd0("idconto").Value
-            TblOutput = TblOutput & " and  idValuta = " & rrcd0("IdValuta").Value
-            TblOutput = TblOutput & " and  IdGruppoCoge = " & rrcd0("IdGruppo").Value
-            TblOutput = TblOutput & " and  idprogettorendiconto = " & rrcd0("idprogettorendiconto").Value
+            TblOutput = TblOutput & " and  idValuta " & IIf(IsDBNull(rrcd0("IdValuta").Value), "is null", "= " & rrcd0("IdValuta").Value)
+            TblOutput = TblOutput & " and  IdGruppoCoge " & IIf(IsDBNull(rrcd0("IdGruppo").Value), "is null", "= " & rrcd0("IdGruppo").Value)
+            TblOutput = TblOutput & " and  idprogettorendiconto " & IIf(IsDBNull(rrcd0("idprogettorendiconto").Value), "is null", "= " & rrcd0("idprogettorendiconto").Value)
             '   Aggiunto
             If Not IsNt(rrcd0("IdSedeCompetenza").Value) Then
                 TblOutput = TblOutput & " and  idsedecompetenza = " & rrcd0("IdSedeCompetenza").Value
@@ -180,8 +180,8 @@ Partial Friend Class ChiusuraBilancio
                     rrcd1("IdValuta").Value = rrcd0("IdValuta").Value
                     rrcd1("idprogettorendiconto").Value = rrcd0("idprogettorendiconto").Value
 
-                    rrcd1("IdSedeCompetenza").Value = rrcd0("IdSedeCompetenza").Value
-                    rrcd1("IdSedeAmm").Value = rrcd0("IdSedeAmm").Value
+                    rrcd1("IdSedeCompetenza").Value = IIf(IsNt(rrcd0("IdSedeCompetenza").Value), 1, rrcd0("IdSedeCompetenza").Value)
+                    rrcd1("IdSedeAmm").Value = IIf(IsNt(rrcd0("IdSedeAmm").Value), 1, rrcd0("IdSedeAmm").Value)
 
                     If Not IsNt(rrcd0("idContatto").Value) Then
                         rrcd1("idContatto").Value = rrcd0("idContatto").Value
@@ -190,7 +190,7 @@ Partial Friend Class ChiusuraBilancio
                     End If
 
                     rrcd1("idconto").Value = rrcd0("idconto").Value
-                    rrcd1("idContatto").Value = rrcd0("idContatto").Value
+                    If Not IsNt(rrcd0("idContatto").Value) Then rrcd1("idContatto").Value = rrcd0("idContatto").Value
                     rrcd1("IdGruppoCoge").Value = rrcd0("IdGruppo").Value
             End Select
 
