@@ -3,6 +3,8 @@ Imports System.Data.SqlClient
 Partial Friend Class ChiusuraC_PAtrimonialiACurr
     Inherits System.Windows.Forms.Form
 
+    Private Shared ReadOnly FontGV As New Font("Microsoft Sans Serif", 12.2, GraphicsUnit.Pixel)
+
     ''' <summary>
     ''' Reloads the grid from the work table named in NomeTabellaGv. The column indexes used below
     ''' follow this select list: 0 IdTransazione, 5 Spunta, 7-10 amounts, 11-12 DValuta/AValuta, 13
@@ -87,8 +89,7 @@ Partial Friend Class ChiusuraC_PAtrimonialiACurr
             For Each column As DataGridViewColumn In DataGridGV.Columns
                 column.HeaderCell =
             New DataGridViewAutoFilterColumnHeaderCell(column.HeaderCell)
-                column.DefaultCellStyle.Font =
-            New Font("Microsoft Sans Serif", 12.2, GraphicsUnit.Pixel)
+                column.DefaultCellStyle.Font = FontGV
             Next
         End If
 
@@ -308,9 +309,9 @@ DataGridViewContentAlignment.MiddleRight
         ' Like with no wildcard works as an equality test on the column name.
         If colName Like "SaldoDare" Then
 
-            Dim Dato As Double
+            Dim Dato As Object = DBNull.Value
 
-            Dato = M
+            If M <> "" Then Dato = CDbl(M)
 
             Dim rs As ADODB.Recordset
 
@@ -328,9 +329,9 @@ DataGridViewContentAlignment.MiddleRight
 
         ElseIf colName Like "SaldoAvere" Then
 
-            Dim Dato As Double
+            Dim Dato As Object = DBNull.Value
 
-            Dato = M
+            If M <> "" Then Dato = CDbl(M)
 
             Dim rs As ADODB.Recordset
 
@@ -346,9 +347,9 @@ DataGridViewContentAlignment.MiddleRight
 
         ElseIf colName Like "TassoReport" Then
 
-            Dim Dato As Double
+            Dim Dato As Object = DBNull.Value
 
-            Dato = M
+            If M <> "" Then Dato = CDbl(M)
 
             Dim rs As ADODB.Recordset
 
@@ -375,7 +376,12 @@ DataGridViewContentAlignment.MiddleRight
 
 errore:
 
-        Resume Next
+        MsgBox(Err.Description, vbExclamation)
+        On Error GoTo -1
+        On Error Resume Next
+        rrcd1.CancelUpdate()
+        rrcd1.Close()
+        RidimensionaGV()
     End Sub
 
     ''' <summary>
