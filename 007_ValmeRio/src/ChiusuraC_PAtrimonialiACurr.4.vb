@@ -110,6 +110,7 @@ Partial Friend Class ChiusuraC_PAtrimonialiACurr
         TDareGV.Text = FormatNumber(0, 2)
         TAvereGV.Text = FormatNumber(0, 2)
         SaldoGV.Text = FormatNumber(0, 2)
+        BalanceGV.Text = FormatNumber(0, 2)
 
         On Error Resume Next
 
@@ -156,10 +157,10 @@ Partial Friend Class ChiusuraC_PAtrimonialiACurr
             MsgBox(S_SelProj)
             Exit Sub
         End If
-        If IsNt(DataTransazione.Text) Then
+        If IsNt(DataTransazione.Text) Or Not IsDate(DataTransazione.Text) Then
             DataTransazione.Focus()
             Errore = True
-            MsgBox(S_SelProj)
+            MsgBox(S_WrongDate)
             Exit Sub
 
         End If
@@ -218,6 +219,7 @@ Partial Friend Class ChiusuraC_PAtrimonialiACurr
             ' An error on one row resumes at the next statement, so the loop still reaches
             ' MoveNext.
             On Error Resume Next
+            Err.Clear()
 
             Dim P_Sede As Double
             Dim C_Valuta As Double
@@ -236,12 +238,15 @@ Partial Friend Class ChiusuraC_PAtrimonialiACurr
             ' Rows outside the target currency are converted. Rows already in it are closed into
             ' euro only when there is a euro amount and the competence branch differs from the
             ' administrative one.
-            If Not C_Valuta = C_ValutaDest Then
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description)
+            ElseIf Not C_Valuta = C_ValutaDest Then
 
                 Tbloutput1 = "select * from partitadoppia where IdTransazione =0"
                 rrcd4.Open(Tbloutput1, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
                 ChiudiACurr(P_Sede, P_Sede, C_Valuta, C_ValutaDest, importo, Saldodarebil, Euro, DValuta, DataFine.Text, DataTransazione.Text, DescrizioneGV.Text, Me.Name, nr_record, (Check2.CheckState), Inizio, Fine)
+                If Err.Number <> 0 Then MsgBox(Err.Description)
                 Nr_RecordTGV.Text = CStr(nr_record)
 
             Else
@@ -255,6 +260,7 @@ Partial Friend Class ChiusuraC_PAtrimonialiACurr
                         rrcd4.Open(Tbloutput1, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
                         ChiudiAEuro(P_Sede, P_Sede, C_Valuta, importo, Euro, DValuta, DataFine.Text, DataTransazione.Text, DescrizioneGV.Text, Me.Name, nr_record, (Check2.CheckState), Inizio, Fine)
+                        If Err.Number <> 0 Then MsgBox(Err.Description)
                         Nr_RecordTGV.Text = CStr(nr_record)
 
 
