@@ -226,6 +226,11 @@ Partial Friend Class ChiusuraC_PAtrimonialiACurr
         If Double.TryParse(TassoCambio_, Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, TassoValore) Then
             TassoCambio_ = TassoValore.ToString(Globalization.CultureInfo.InvariantCulture)
         Else
+            If Not IsNt(C_ValutaOr) AndAlso Not IsNt(C_ValutaDest) Then
+                MsgBox("Tasso di cambio non valido.")
+                Me.Cursor = Cursors.Default
+                Exit Sub
+            End If
             ' Any error in the update below is ignored here, because On Error Resume Next is still
             ' in effect.
             TassoCambio_ = ""
