@@ -21,7 +21,7 @@ Partial Friend Class ChiusuraC_PAtrimonialiACurr
         sql = sql & vbCrLf & " From valute V"
         sql = sql & vbCrLf & " INNER JOIN Partitadoppia P on P.idValuta = V.id"
         sql = sql & vbCrLf & " Where "
-        sql = sql & vbCrLf & " ( P.idconto = " & C_Conto
+        sql = sql & vbCrLf & " (( P.idconto = " & C_Conto
         ' With no office chosen, entries of every office count. Otherwise an entry matches on
         ' either the competence office or the administrative office.
         If Not IsNt(C_Sede) Then
@@ -36,7 +36,7 @@ Partial Friend Class ChiusuraC_PAtrimonialiACurr
             sql = sql & vbCrLf & " Where idValuta= V.id and  P.idProgettorendiconto =" & C_Progetto
             sql = sql & vbCrLf & ")"
         End If
-        sql = sql & vbCrLf & ") OR  V.id = 1001 "
+        sql = sql & vbCrLf & ") OR  V.id = 1001) "
         sql = sql & vbCrLf & " And not V.id = " & C_ValutaOr
         ' The join yields one row per entry. Grouping leaves one row per currency.
         sql = sql & vbCrLf & " GROUP BY "
