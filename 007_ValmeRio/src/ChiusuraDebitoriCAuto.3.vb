@@ -361,9 +361,8 @@ Partial Friend Class ChiusuraDebitoriCAuto
 
             ' The receiving account is looked up from the source row's contact.
             .Fields("idconto").Value = IdContoRiLeggi(rrcd0.Fields("idContatto").Value)
-            ' IdGruppo is taken from the source row's account, not from the receiving account set
-            ' just above.
-            .Fields("IdGruppo").Value = Conto_Collegato(rrcd0.Fields("idconto").Value)
+            ' IdGruppo is taken from the receiving account set just above.
+            .Fields("IdGruppo").Value = Conto_Collegato(.Fields("idconto").Value)
             .Fields("idContatto").Value = 0
 
             If Not IsNt(rrcd0.Fields("idContatto").Value) And F_Anagrafica(.Fields("idconto").Value) Then _
