@@ -17,8 +17,9 @@ Partial Friend Class ChiusuraDebitoriCAuto
 
 
 
-        ' Any error shows its message and resumes at the next statement. A failing row or update
-        ' therefore does not stop the later rows or the link record from being written.
+        ' Any error shows its message, drops the row being written and goes back to the caller. A
+        ' failing row or update therefore stops the later rows and the link record from being
+        ' written.
         On Error GoTo ChiudiSaldiEuro_Error
 
         ' iii is read after this call as the transaction number shared by the next two rows.
@@ -403,9 +404,8 @@ Partial Friend Class ChiusuraDebitoriCAuto
             ' credited with Euro to close row 3.
             .Fields("idconto").Value = IdContoRiLeggi(rrcd0.Fields("idContatto").Value)
 
-            ' The group comes from the original rrcd0 account, not from the account set on this
-            ' row.
-            .Fields("IdGruppo").Value = Conto_Collegato(rrcd0.Fields("idconto").Value)
+            ' The group comes from the account set on this row.
+            .Fields("IdGruppo").Value = Conto_Collegato(.Fields("idconto").Value)
             .Fields("idContatto").Value = 0
 
 
@@ -528,6 +528,7 @@ ChiudiSaldiEuro_Error:
 
 
         MsgBox(Err.Description)
-        Resume Next
+        rrcd4.CancelUpdate()
+        Err.Raise(Err.Number, Err.Source, Err.Description)
     End Sub
 End Class
