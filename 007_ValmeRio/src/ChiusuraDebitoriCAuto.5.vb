@@ -49,7 +49,7 @@ Partial Friend Class ChiusuraDebitoriCAuto
         If IsNothing.IsNt(DataReg.Text) = True Or IsDate(DataReg.Text) = False Then
             ApriDbSede.Errore = True
             MsgBox(S_WrongDate)
-            Data.Focus()
+            DataReg.Focus()
             Exit Sub
         End If
         If IsNothing.IsNt(Data.Text) = True Or IsDate(Data.Text) = False Then
@@ -110,6 +110,7 @@ Partial Friend Class ChiusuraDebitoriCAuto
             rrcd4.Open(Tbloutput1, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
             Do Until rrcd0.EOF
+                Err.Clear()
                 ' Target values are fixed for every row; with C_Progetto at 10000001 the first
                 ' branch sets both seats to 1.
                 C_Valuta = 1001
@@ -149,9 +150,9 @@ avanti:
                 End If
                 ProgressBar1.Value = CInt(PosizioneBarra)
 
-                ' Every visited row leaves the work table, whether it was closed or skipped, so a
-                ' second run does not handle it again.
-                rrcd0.Delete()
+                ' Every visited row that raised no error leaves the work table, whether it was
+                ' closed or skipped, so a second run does not handle it again.
+                If Err.Number = 0 Then rrcd0.Delete()
                 rrcd0.MoveNext()
             Loop
             Close_rrcd()
@@ -481,7 +482,7 @@ avanti:
         Dim Colvisibile As Short
         On Error Resume Next
         If IsNothing.IsNt(Me.DataGrid1.Rows.Count) Then Exit Sub
-        If IsNothing.IsNt(PosDgv1) Then Exit Sub
+        If DataGrid1.CurrentRow Is Nothing Then Exit Sub
 
         If e.RowIndex >= 0 Then
             Dim c As DataGridViewImageCell
