@@ -29,6 +29,10 @@ Partial Friend Class ChiusuraDebitoriCAuto
                     Dim d1 As Date
                     Dim D2 As Date
                     Dim d3 As Double
+                    If Not IsDate(Me.Data.Text) Then
+                        Me.Data.Focus()
+                        Exit Sub
+                    End If
                     D2 = CDate(Me.Data.Text)
                     ' The start is 1 January of the year after the year of F_DataBilancio, so a
                     ' balance date in year N gives 1 January of N+1.
@@ -165,6 +169,7 @@ L2:
                 DataReg.SelectionStart = 0
                 DataReg.SelectionLength = Len(DataReg.Text)
                 DataReg.Focus()
+                GoTo L0
             Else
                 Me.DataReg.Text = Val_Data
                 ' The same date is passed as both ends of the range checked by ControllaDate.
@@ -357,6 +362,7 @@ L0:
                     DataReg.SelectionStart = 0
                     DataReg.SelectionLength = Len(DataReg.Text)
                     DataReg.Focus()
+                    Exit Sub
                 Else
                     Me.DataReg.Text = Val_Data
                     If ControllaDate(CDate(DataReg.Text), CDate(DataReg.Text), 10000001, Id_SedeGlobale) = False Then
