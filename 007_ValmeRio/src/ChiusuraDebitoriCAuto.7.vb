@@ -166,10 +166,13 @@ errore_caricamento:
         SaldoOng.Text = FormatNumber(0, 2, TriState.False)
         With rrcd30
             .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-            If Not .EOF Then
-                SaldoOng.Text = FormatNumber(.Fields("saldoeuro").Value, 2, TriState.False)
-            End If
-            .Close()
+            Try
+                If Not .EOF AndAlso Not IsDBNull(.Fields("saldoeuro").Value) Then
+                    SaldoOng.Text = FormatNumber(.Fields("saldoeuro").Value, 2, TriState.False)
+                End If
+            Finally
+                .Close()
+            End Try
         End With
 
         sql = " SELECT"
@@ -202,10 +205,13 @@ errore_caricamento:
         saldoProgetti.Text = FormatNumber(0, 2, TriState.False)
         With rrcd30
             .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-            If Not .EOF Then
-                saldoProgetti.Text = FormatNumber(.Fields("saldoeuro").Value, 2, TriState.False)
-            End If
-            .Close()
+            Try
+                If Not .EOF AndAlso Not IsDBNull(.Fields("saldoeuro").Value) Then
+                    saldoProgetti.Text = FormatNumber(.Fields("saldoeuro").Value, 2, TriState.False)
+                End If
+            Finally
+                .Close()
+            End Try
         End With
     End Sub
 End Class
