@@ -56,8 +56,7 @@ Partial Class ChiusuraDebitoriCAuto
         sql = sql & vbCrLf & ", 0"
         sql = sql & vbCrLf & ",  SUM(partitadoppia.EuroDepositi - partitadoppia.EuroPrelievi) AS [SaldoEuro] "
 
-        sql = sql & vbCrLf & ", (SELECT SUM(EuroDepositi - EuroPrelievi) As S from partitadoppia where IdContatto = Partitadoppia.idcontatto"
-        sql = sql & vbCrLf & " AND DATATransazione between " & StringaData(Id_DataEsercizio) & " and " & StringaData(Data.Text) & ")"
+        sql = sql & vbCrLf & ", 0"
 
         sql = sql & vbCrLf & ", 0"
         sql = sql & vbCrLf & ", 0"
