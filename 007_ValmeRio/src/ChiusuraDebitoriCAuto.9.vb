@@ -179,7 +179,7 @@ Partial Friend Class ChiusuraDebitoriCAuto
                 .Fields("C_Comp").Value = F_CountidContattoComp(DataComodo, CDate(Data.Text), .Fields("IdSedeCompetenza").Value, 0, .Fields("idContatto").Value)
                 .Fields("min_comp").Value = F_MinCompidContatto(DataComodo, CDate(Data.Text), .Fields("IdSedeCompetenza").Value, 0, .Fields("idContatto").Value)
                 .Fields("C_Amm").Value = F_CountidContattoAmm(DataComodo, CDate(Data.Text), .Fields("IdSedeAmm").Value, 0, .Fields("idContatto").Value)
-                .Fields("Min_Amm").Value = F_MinAmmidContatto(DataComodo, CDate(Data.Text), .Fields("IdSedeCompetenza").Value, 0, .Fields("idContatto").Value)
+                .Fields("Min_Amm").Value = F_MinAmmidContatto(DataComodo, CDate(Data.Text), .Fields("IdSedeAmm").Value, 0, .Fields("idContatto").Value)
 
                 ' The signed balance is split into two non-negative columns. For example, -250
                 ' gives importoprelievi 250. A zero balance gives 0 in both columns.
