@@ -19,6 +19,7 @@ Inherits System.Windows.Forms.Form
     Dim PosizioneBarra As Decimal
     Dim Euro, importo, DValuta As Double
     Dim Inizio, Fine As Integer
+    Dim PrimaRigaFallita As Boolean
     ''' <summary>
     ''' Rebuilds the grid from the working table joined to its lookup tables. The column indexes
     ''' used below follow this select list, so adding or moving a field shifts them.
@@ -150,6 +151,7 @@ Inherits System.Windows.Forms.Form
     ''' importo and DValuta.
     ''' </summary>
     Sub ChiudiSaldi(ByRef C_Progetto As Double, ByRef C_Sede As Double, ByRef C_SedeAmm As Double, ByRef C_Valuta As Double)
+        PrimaRigaFallita = False
         If IsNt(Euro) And IsNt(importo) And IsNt(DValuta) Then
             Exit Sub
         End If
@@ -235,8 +237,8 @@ Inherits System.Windows.Forms.Form
         rrcd4.Fields("Definito").Value = True
         rrcd4.Fields("idsede").Value = Sede_Passaggio
         rrcd4.Fields("numerotransazione").Value = iii
-        ' From here to the end of the method, errors are passed over without a message. A failing
-        ' badge, ISO or update call does not stop the second line.
+        ' From here on, errors are passed over without a message, except a failed save of the first
+        ' line, which stops the pair. A failing badge or ISO call does not stop the second line.
         On Error Resume Next
         If F_UsaBadge(rrcd4.Fields("idconto").Value) Then
             rrcd4.Fields("Badge").Value = rrcd0.Fields("Badge").Value
@@ -254,7 +256,15 @@ Inherits System.Windows.Forms.Form
             .Fields("IsoValuta").Value = F_ValutaIso(F_ValutaReport(.Fields("idprogettorendiconto").Value))
             .Fields("TassoCambio").Value = 1
         End With
+        Err.Clear()
         Call Cn_rcd1Update(rrcd4)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            rrcd4.CancelUpdate()
+            rrcd4.Close()
+            PrimaRigaFallita = True
+            Exit Sub
+        End If
 
         rrcd4.AddNew()
         rrcd4.Fields("dataTransazione").Value = DataReg.Text
@@ -431,8 +441,9 @@ Errore:
 
         Do Until rrcd0.EOF
             If rrcd0.Fields("Spunta").Value = True And Not ControllaDate(CDate(DataReg.Text), CDate(DataReg.Text), rrcd0.Fields("idprogettorendiconto").Value, Id_SedeGlobale) Then
-                Call MsgBox(S_WrongDate() & " " & rrcd0.Fields("titolobreve").Value, MsgBoxStyle.OkOnly)
+                Call MsgBox(S_WrongDate() & " " & CaricaValore("progetti", "titolobreve", "id", rrcd0.Fields("idprogettorendiconto").Value), MsgBoxStyle.OkOnly)
                 DataReg.Focus()
+                rrcd0.Close()
                 Exit Sub
             End If
             rrcd0.MoveNext()
@@ -487,7 +498,9 @@ Errore:
             End If
             ProgressBar1.Value = PosizioneBarra
             ' The row is deleted after posting, so running again does not post it a second time.
-            rrcd0.Delete(AffectEnum.adAffectCurrent)
+            If Not PrimaRigaFallita Then
+                rrcd0.Delete(AffectEnum.adAffectCurrent)
+            End If
             rrcd0.MoveNext()
         Loop
         Call Close_rrcd()
@@ -1045,7 +1058,7 @@ Errore:
 
         Else
             sql = sql & vbCrLf & " and C.idmastro between 2 and 3"
-            sql = sql & vbCrLf & " and not p.idcontatto > 0 or  p.idcontatto is null "
+            sql = sql & vbCrLf & " and (not p.idcontatto > 0 or  p.idcontatto is null) "
         End If
 
 
