@@ -309,7 +309,7 @@ Partial Friend Class ChiusuraPAtrimonialiACurr
         If IsNt(C_Progetto) Then Exit Sub
         If DataGrid1 Is Nothing Then Exit Sub
         If IsNt(DataGrid1.Rows.Count) Then Exit Sub
-        If IsNt(PosDgv1) Then Exit Sub
+        If e.RowIndex < 0 Then Exit Sub
         Dim ColName As String = DataGrid1.Columns(e.ColumnIndex).Name
 
         Select Case LCase(ColName)
@@ -618,7 +618,7 @@ Partial Friend Class ChiusuraPAtrimonialiACurr
         If IsNt(C_Progetto) Then DcProgettoL.Focus() : Exit Sub
         If IsNt(C_Progetto) Then DcProgettoL.Focus() : Exit Sub
 
-        If IsNt(DataReg) Then DataReg.Text = DateSerial(Year(F_DataEsercizio()), 12, 31)
+        If IsNt(DataReg.Text) Then DataReg.Text = DateSerial(Year(F_DataEsercizio()), 12, 31)
         DataReg.Select(0, Len(DataReg.Text))
 
     End Sub
@@ -815,7 +815,7 @@ L0:
         If IsNt(C_ValutaDest) Then Errore = True : MsgBox(S_SelCurr) : Exit Sub
         If IsNt(Descrizione.Text) Then Descrizione.Focus() : Exit Sub
         If IsNt(DataReg.Text) Then DataReg.Focus() : Errore = True : MsgBox(S_SelProj) : Exit Sub
-        If IsNt(DataReg.Text) Then DataReg.Focus() : Errore = True : MsgBox(S_SelProj) : Exit Sub
+        If Not IsDate(DataReg.Text) Then Errore = True : MsgBox(S_WrongDate) : DataReg.Focus() : Exit Sub
         If IsNt(Data.Text) Or Not IsDate(Data.Text) Then Errore = True : MsgBox(S_WrongDate) : Data.Focus() : Exit Sub
         If Not ControllaDate(CDate(DataReg.Text), CDate(DataReg.Text), C_Progetto, 0) Then Errore = True : Data.Focus() : Exit Sub
         If IsNt(C_Sede) And C_Progetto = 10000001 Then DCSede.Focus() : Exit Sub
