@@ -265,8 +265,8 @@ Partial Friend Class ChiusuraPAtrimonialiaOng
                         DataFine.Focus()
                         Exit Sub
                     End If
+                    DescrizioneCPO.Focus()
                 End If
-                DescrizioneCPO.Focus()
             Else
             End If
         Else
