@@ -348,7 +348,7 @@ Partial Friend Class ChiusuraPAtrimonialiaOng
             Exit Sub
         End If
 
-        If IsNothing.IsNt(DataReg.Text) Then
+        If IsNothing.IsNt(DataReg.Text) Or Not IsDate(DataReg.Text) Then
             DataReg.Focus()
             Errore = True
             MsgBox(S_SelProj())
