@@ -156,9 +156,9 @@ Partial Friend Class ChiusuraPAtrimonialiaOng
         End If
 
         While rrcd0.EOF = False
-            ' From here to the end of the procedure a runtime error skips the failing statement
-            ' and the loop carries on, so one row that fails does not stop the run.
-            On Error Resume Next
+            ' From here to the end of the procedure a runtime error stops the run and is shown,
+            ' and the series update and reload are not done.
+            On Error GoTo ErroreCPO8
 
             ' Each balance is withdrawals minus deposits: 500 withdrawn and 200 deposited give
             ' 300. The same sign rule holds for the euro and currency amounts.
@@ -179,7 +179,7 @@ Partial Friend Class ChiusuraPAtrimonialiaOng
             Tbloutput1 = "select * from partitadoppia where idtransazione =0"
 
 
-            rrcd4.Open(Tbloutput1, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+            If rrcd4.State = ObjectStateEnum.adStateClosed Then rrcd4.Open(Tbloutput1, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
             If Not IsNt(Euro) Then
                 Estingui(SedeEse, SedeEse, importo, Euro, DValuta, DataFine.Text, DataReg.Text, DescrizioneCPO.Text, Me.Name, nr_recordCPO, Check2CPO.CheckState, Inizio, Fine)
@@ -206,6 +206,11 @@ Partial Friend Class ChiusuraPAtrimonialiaOng
         ' Reloads the closure list so it reflects the postings just made.
         CaricaChiusureCPONEW()
 
+        Exit Sub
+ErroreCPO8:
+        MsgBox(Err.Description)
+        Close_rrcd()
+        ProgressBar1.Visible = False
     End Sub
 
     Private Sub ButCPO9_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ButCPO9.Click
@@ -317,7 +322,7 @@ Partial Friend Class ChiusuraPAtrimonialiaOng
         End If
 
         While rrcd0.EOF = False
-            On Error Resume Next
+            On Error GoTo ErroreCPO10
 
             importo = rrcd0("importoprelievi").Value - rrcd0("importodepositi").Value
             Euro = rrcd0("europrelievi").Value - rrcd0("eurodepositi").Value
@@ -333,7 +338,7 @@ Partial Friend Class ChiusuraPAtrimonialiaOng
                 ' Estingui. ButCPO8 passes the competence site in both places.
                 IdValuta = rrcd0("IdSedeAmm").Value
                 Tbloutput1 = "select * from partitadoppia where idtransazione =0"
-                rrcd4.Open(Tbloutput1, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+                If rrcd4.State = ObjectStateEnum.adStateClosed Then rrcd4.Open(Tbloutput1, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
                 If Not IsNt(Euro) Then
 
                     Estingui(SedeEse, IdValuta, importo, Euro, DValuta, DataFine.Text, DataReg.Text, DescrizioneCPO.Text, Me.Name, nr_recordCPO, Check2CPO.CheckState, Inizio, Fine)
@@ -362,6 +367,11 @@ Partial Friend Class ChiusuraPAtrimonialiaOng
         ProgressBar1.Visible = False
         CaricaChiusureCPONEW()
 
+        Exit Sub
+ErroreCPO10:
+        MsgBox(Err.Description)
+        Close_rrcd()
+        ProgressBar1.Visible = False
     End Sub
 
 
@@ -433,7 +443,7 @@ Partial Friend Class ChiusuraPAtrimonialiaOng
         rrcd4.Open(Tbloutput1, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
         While rrcd0.EOF = False
-            On Error Resume Next
+            On Error GoTo ErroreCPO11
 
             importo = rrcd0("importoprelievi").Value - rrcd0("importodepositi").Value
             Euro = rrcd0("europrelievi").Value - rrcd0("eurodepositi").Value
@@ -446,7 +456,7 @@ Partial Friend Class ChiusuraPAtrimonialiaOng
                 If Not (rrcd0("IdSedeCompetenza").Value = rrcd0("IdSedeAmm").Value) Or Not (rrcd0("IdValuta").Value = 1001) Then
                     sedeEse = rrcd0("IdSedeCompetenza").Value
                     Tbloutput1 = "select * from partitadoppia where idtransazione =0"
-                    rrcd4.Open(Tbloutput1, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+                    If rrcd4.State = ObjectStateEnum.adStateClosed Then rrcd4.Open(Tbloutput1, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
                     ChiudiAEuro(sedeEse, sedeEse, 1001, importo, Euro, DValuta, DataFine.Text, DataReg.Text, DescrizioneCPO.Text, Me.Name, nr_recordCPO, Check2CPO.CheckState, Inizio, Fine)
 
                     Nr_RecordTCPO.Text = nr_recordCPO
@@ -471,6 +481,12 @@ Partial Friend Class ChiusuraPAtrimonialiaOng
         ProgressBar1.Visible = False
 
         CaricaChiusureCPONEW()
+
+        Exit Sub
+ErroreCPO11:
+        MsgBox(Err.Description)
+        Close_rrcd()
+        ProgressBar1.Visible = False
     End Sub
 
 
