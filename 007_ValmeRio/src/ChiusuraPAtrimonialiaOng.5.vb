@@ -173,7 +173,7 @@ Partial Friend Class ChiusuraPAtrimonialiaOng
                     Valore = DataGridCPO.Rows(PosDgvCPO1).Cells("Importodepositi").Value
                     Dim Descrizione As String
                     Descrizione = DataGridCPO.Rows(PosDgvCPO1).Cells("descrizione").Value
-                    If Not IsNt(Valore) And Not valore like "euro" Then
+                    If Not IsNt(Valore) And Not LCase(Descrizione) Like "euro" Then
                         TextBox1CPO.Text = CambioUIC(Descrizione, Valore, DataFine.Text)
                     End If
                 Case "europrelievi"
@@ -181,7 +181,7 @@ Partial Friend Class ChiusuraPAtrimonialiaOng
                     Valore = DataGridCPO.Rows(PosDgvCPO1).Cells("importoprelievi").Value
                     Dim Descrizione As String
                     Descrizione = DataGridCPO.Rows(PosDgvCPO1).Cells("descrizione").Value
-                    If Not IsNt(Valore) And Not valore like "euro" Then
+                    If Not IsNt(Valore) And Not LCase(Descrizione) Like "euro" Then
                         TextBox1CPO.Text = CambioUIC(Descrizione, Valore, DataFine.Text)
                     End If
             End Select
@@ -195,7 +195,7 @@ Partial Friend Class ChiusuraPAtrimonialiaOng
                     Valore = DataGridCPO.Rows(PosDgvCPO1).Cells("Importodepositi").Value
                     Dim Descrizione As String
                     Descrizione = DataGridCPO.Rows(PosDgvCPO1).Cells("descrizione").Value
-                    If Not IsNt(Valore) And Not valore like "euro" Then
+                    If Not IsNt(Valore) And Not LCase(Descrizione) Like "euro" Then
                         TextBox1CPO.Text = Cambio(Descrizione, Valore, DataFine.Text)
                     End If
                 Case "europrelievi"
@@ -203,7 +203,7 @@ Partial Friend Class ChiusuraPAtrimonialiaOng
                     Dim Descrizione As String
                     Valore = DataGridCPO.Rows(PosDgvCPO1).Cells("importoprelievi").Value
                     Descrizione = DataGridCPO.Rows(PosDgvCPO1).Cells("descrizione").Value
-                    If Not IsNt(Valore) And Not valore like "euro" Then
+                    If Not IsNt(Valore) And Not LCase(Descrizione) Like "euro" Then
                         TextBox1CPO.Text = Cambio(Descrizione, Valore, DataFine.Text)
                     End If
             End Select
