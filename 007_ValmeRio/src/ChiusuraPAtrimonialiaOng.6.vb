@@ -91,7 +91,7 @@ Partial Friend Class ChiusuraPAtrimonialiaOng
             Close_rrcd()
             Exit Sub
         End If
-        On Error Resume Next
+        On Error GoTo ErroreCaricamento
 
         While rrcd0.EOF = False
             With rrcd1
@@ -217,6 +217,15 @@ Partial Friend Class ChiusuraPAtrimonialiaOng
         Cursor = Cursors.Default
 
         RidimensionaCPO()
+        Exit Sub
+
+ErroreCaricamento:
+        Dim MessaggioErrore As String = Err.Description
+        On Error Resume Next
+        ProgressBar1.Visible = False
+        Close_rrcd()
+        Cursor = Cursors.Default
+        MsgBox(MessaggioErrore, MsgBoxStyle.Critical)
 
     End Sub
 
