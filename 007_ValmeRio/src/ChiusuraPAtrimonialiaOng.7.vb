@@ -21,7 +21,7 @@ Partial Class ChiusuraPAtrimonialiaOng
             MsgBox(S_SelProj)
             Exit Sub
         End If
-        If IsNt(DataFine.Text) Or Not IsDate(DataFine.Text) Then
+        If IsNt(DataFine.Text) Or Not IsDate(DataFine.Text) Or IsNt(DataReg.Text) Or Not IsDate(DataReg.Text) Then
             Errore = True
             MsgBox(S_WrongDate)
 
