@@ -13,12 +13,11 @@ Partial Friend Class ChiusuraPAtrimonialiaOng
         If LCase(NomeCampoCell) = "eurodepositi" Then
             Dim ImportoDepo As Double
             Dim desc As String
-            ImportoDepo = DataGridCPO.Rows(C_rig).Cells("Importodepositi").Value
-            desc = DataGridCPO.Rows(C_rig).Cells("descrizione").Value
+            ImportoDepo = DataGridCPO.Rows(e.RowIndex).Cells("Importodepositi").Value
+            desc = DataGridCPO.Rows(e.RowIndex).Cells("descrizione").Value
             If Not (IsNt(ImportoDepo)) And Not (ImportoDepo Like "euro") Then
-                ' The converted amount goes to the row stored in PosDgvCPO1 by the key, click and
-                ' enter handlers, not to e.RowIndex.
-                DataGridCPO.Rows(PosDgvCPO1).Cells("Eurodepositi").Value = CambioUIC(desc, ImportoDepo, DataFine.Text)
+                ' The converted amount goes to the double-clicked row, e.RowIndex.
+                DataGridCPO.Rows(e.RowIndex).Cells("Eurodepositi").Value = CambioUIC(desc, ImportoDepo, DataFine.Text)
             End If
 
 
@@ -26,10 +25,10 @@ Partial Friend Class ChiusuraPAtrimonialiaOng
 
             Dim ImportoPreli As Double
             Dim desc As String
-            ImportoPreli = DataGridCPO.Rows(C_rig).Cells("importoprelievi").Value
-            desc = DataGridCPO.Rows(C_rig).Cells("descrizione").Value
+            ImportoPreli = DataGridCPO.Rows(e.RowIndex).Cells("importoprelievi").Value
+            desc = DataGridCPO.Rows(e.RowIndex).Cells("descrizione").Value
             If Not (IsNt(ImportoPreli)) And Not (ImportoPreli Like "euro") Then
-                DataGridCPO.Rows(PosDgvCPO1).Cells("Europrelievi").Value = CambioUIC(desc, ImportoPreli, DataFine.Text)
+                DataGridCPO.Rows(e.RowIndex).Cells("Europrelievi").Value = CambioUIC(desc, ImportoPreli, DataFine.Text)
             End If
         End If
     End Sub
@@ -313,8 +312,8 @@ Partial Friend Class ChiusuraPAtrimonialiaOng
         PosStartCPO1 = DataGridCPO.FirstDisplayedScrollingRowIndex
         PosDgvCPO1 = DataGridCPO.CurrentRow.Index
         On Error Resume Next
-        ValoreCampo = Replace(DataGridCPO.Rows(PosDgvCPO1).Cells(NomeCampo).Value, ".", ",")
         ValoreCampo = DataGridCPO.Rows(PosDgvCPO1).Cells(NomeCampo).Value
+        ValoreCampo = Replace(ValoreCampo, ".", ",")
         On Error GoTo L0
         If IsNumeric(ValoreCampo) Then
         End If
@@ -323,7 +322,7 @@ Partial Friend Class ChiusuraPAtrimonialiaOng
         sql = sql & vbCrLf & "  EuroDepositi ,"
         sql = sql & vbCrLf & "  EuroPrelievi , "
         Dim ImportoNuovo As Double
-        If NomeCampo Like "ImportoDepositi" Or NomeCampo Like "ImportoPrelievi" Or NomeCampo Like "EuroDepositi" Or NomeCampo Like "EuroPrelievi" Then
+        If (NomeCampo Like "ImportoDepositi" Or NomeCampo Like "ImportoPrelievi" Or NomeCampo Like "EuroDepositi" Or NomeCampo Like "EuroPrelievi") And IsNumeric(ValoreCampo) Then
             ImportoNuovo = CDbl(ValoreCampo)
             With rrcd1
                 ' Only the four amount columns are written back, and edits in other columns stay
