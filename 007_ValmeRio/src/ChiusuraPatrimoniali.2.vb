@@ -241,9 +241,10 @@ Partial Friend Class ChiusuraPatrimoniali
         DataGrid1.Columns(7).HeaderText = "Saldo A Val"
         DataGrid1.Columns(8).HeaderText = "Saldo D €"
         DataGrid1.Columns(9).HeaderText = "Saldo A €"
-        For i = 10 To DataGrid1.Columns.Count - 4
+        For i = 10 To DataGrid1.Columns.Count - 5
             DataGrid1.Columns(i).Visible = False
         Next i
+        DataGrid1.Columns(21).Visible = False
         DataGrid1.Columns(18).HeaderText = "Progetto"
         DataGrid1.Columns(18).Width = 230
         DataGrid1.Columns(19).Width = 130
