@@ -37,6 +37,12 @@ Partial Friend Class ChiusuraPatrimoniali
 
         rrcdVerifica = rrcd3
         If IsNt(StringaExportDataGrid1) Then Exit Sub
+        If IsNt(DataReg.Text) Or IsDate(DataReg.Text) = False Then
+            Errore = True
+            MsgBox(S_WrongDate)
+            DataReg.Focus()
+            Exit Sub
+        End If
         rrcdVerifica.Open(StringaExportDataGrid1, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
         ' Any checked row that fails the date check stops the whole run before anything is posted.
@@ -305,6 +311,9 @@ Partial Friend Class ChiusuraPatrimoniali
             Tbloutput1 = "select * from partitadoppia where idtransazione =0"
             rrcd4.Open(Tbloutput1, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         End If
+
+        Inizio = 0
+        Fine = 0
 
         Do Until rrcd0.EOF = True
 
