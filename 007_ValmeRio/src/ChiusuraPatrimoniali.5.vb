@@ -14,7 +14,7 @@ Partial Friend Class ChiusuraPatrimoniali
             While Not .EOF
                 C_ProgettoTemp = .Fields("idprogettorendiconto").Value
                 ' A ticked Boolean field reads as -1 through ADO, so -1 means selected.
-                If .Fields("Spunta").Value = -1 And (ControllaDate((DataReg.Text), (DataReg.Text), Id_Progetto, 0) = False) Then
+                If .Fields("Spunta").Value = -1 And (ControllaDate((DataReg.Text), (DataReg.Text), C_ProgettoTemp, 0) = False) Then
                     MsgBox(S_WrongDate & " " & CaricaValore("Progetti", "titolobreve", "id", C_ProgettoTemp))
                     DataReg.Focus()
 
@@ -38,7 +38,7 @@ Partial Friend Class ChiusuraPatrimoniali
         ElseIf IsNt(DataReg.Text) Or IsDate(DataReg.Text) = False Then
             Errore = True
             MsgBox(S_WrongDate)
-            Data.Focus()
+            DataReg.Focus()
         Else
             ' On Error Resume Next stays in force for the rest of this procedure. A failing query
             ' or posting is skipped and the loop goes on, so the numbering update and the range
@@ -124,7 +124,7 @@ uscita:
 
             While Not .EOF
                 C_ProgettoTemp = .Fields("idprogettorendiconto").Value
-                If .Fields("Spunta").Value = -1 And (ControllaDate((DataReg.Text), (DataReg.Text), Id_Progetto, 0) = False) Then
+                If .Fields("Spunta").Value = -1 And (ControllaDate((DataReg.Text), (DataReg.Text), C_ProgettoTemp, 0) = False) Then
                     MsgBox(S_WrongDate & " " & CaricaValore("Progetti", "titolobreve", "id", C_ProgettoTemp))
                     DataReg.Focus()
 
