@@ -23,7 +23,7 @@ Partial Friend Class ChiusuraPatrimoniali
             sql = sql & vbCrLf & " order by  P.NomeConto + ' ' +  P.ContoReport"
             CaricaCB(DataCombo2, sql, "nomeconto", "IdConto")
             On Error Resume Next
-            DataCombo2.Text = CaricaValore("conti", "ContoReport + ' ' + NomeConto", "idconto", C_Conto)
+            DataCombo2.Text = CaricaValore("conti", "NomeConto + ' ' + ContoReport", "idconto", C_Conto)
         End If
         If eventArgs.KeyCode = Keys.F3 And eventArgs.Shift = 0 Then
 
@@ -85,7 +85,7 @@ Partial Friend Class ChiusuraPatrimoniali
 
             CaricaCB(DataCombo2, sql, "nomeconto", "IdConto")
             On Error Resume Next
-            DataCombo2.Text = CaricaValore("conti", "ContoReport + ' ' + NomeConto", "idconto", C_Conto)
+            DataCombo2.Text = CaricaValore("conti", "NomeConto + ' ' + ContoReport", "idconto", C_Conto)
         End If
     End Sub
 
