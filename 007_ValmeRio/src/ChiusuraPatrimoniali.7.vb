@@ -27,7 +27,11 @@ Partial Friend Class ChiusuraPatrimoniali
         With rrcd0
             .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If Not .EOF Then
-                Me.SaldoOng.Text = FormatNumber(.Fields("saldoeuro").Value, 2, TriState.False, TriState.UseDefault, TriState.UseDefault)
+                If Not IsDBNull(.Fields("saldoeuro").Value) Then
+                    Me.SaldoOng.Text = FormatNumber(.Fields("saldoeuro").Value, 2, TriState.False, TriState.UseDefault, TriState.UseDefault)
+                Else
+                    Me.SaldoOng.Text = FormatNumber(0, 2, TriState.False, TriState.UseDefault, TriState.UseDefault)
+                End If
             Else
                 Me.SaldoOng.Text = FormatNumber(0, 2, TriState.False, TriState.UseDefault, TriState.UseDefault)
             End If
@@ -53,7 +57,11 @@ Partial Friend Class ChiusuraPatrimoniali
         With rrcd0
             .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If Not .EOF Then
-                Me.saldoProgetti.Text = FormatNumber(.Fields("saldoeuro").Value, 2, TriState.False, TriState.UseDefault, TriState.UseDefault)
+                If Not IsDBNull(.Fields("saldoeuro").Value) Then
+                    Me.saldoProgetti.Text = FormatNumber(.Fields("saldoeuro").Value, 2, TriState.False, TriState.UseDefault, TriState.UseDefault)
+                Else
+                    Me.saldoProgetti.Text = FormatNumber(0, 2, TriState.False, TriState.UseDefault, TriState.UseDefault)
+                End If
             Else
                 Me.saldoProgetti.Text = FormatNumber(0, 2, TriState.False, TriState.UseDefault, TriState.UseDefault)
             End If
@@ -124,16 +132,31 @@ Partial Friend Class ChiusuraPatrimoniali
         sql = sql & vbCrLf & " or SUM(partitadoppia.EuroDepositi - partitadoppia.EuroPrelievi)<>0)"
         Me.Cursor = System.Windows.Forms.Cursors.AppStarting
 
-        ' From here on, errors are ignored and execution continues with the next statement.
+        ' From here on, errors are ignored and execution continues with the next statement, except
+        ' that a failed open of rrcd0 or rrcd1 is shown and ends the load.
         On Error Resume Next
         ' Closes the shared recordsets before rrcd0 and rrcd1 are reopened.
         Close_rrcd()
+        Err.Clear()
         rrcd0.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Me.Cursor = System.Windows.Forms.Cursors.Default
+            Close_rrcd()
+            Exit Sub
+        End If
         ' The work table is emptied before each rebuild, so it only ever holds the current
         ' selection.
         EseguiSqlComm("delete from " & NomeTabella)
 
         rrcd1.Open(NomeTabella, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Me.Cursor = System.Windows.Forms.Cursors.Default
+            Ridimensiona()
+            Close_rrcd()
+            Exit Sub
+        End If
 
         If Not rrcd0.EOF Then
             ' The move to the last row makes RecordCount known before the step is computed. For
