@@ -29,7 +29,7 @@ Partial Class ChiusuraPatrimonialiC
 
         rs.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
-        If rs.EOF = False Then
+        If rs.EOF = False AndAlso Not IsDBNull(rs.Fields("saldoeuro").Value) Then
             SaldoOng.Text = FormatNumber(rs!saldoeuro, 2, TriState.False)
 
         Else
@@ -71,7 +71,7 @@ Partial Class ChiusuraPatrimonialiC
         rs = rrcd30
         rs.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
-        If rs.EOF = False Then
+        If rs.EOF = False AndAlso Not IsDBNull(rs.Fields("saldoeuro").Value) Then
             saldoProgetti.Text = FormatNumber(rs!saldoeuro, 2, TriState.False)
 
         Else
@@ -270,6 +270,7 @@ Partial Class ChiusuraPatrimonialiC
             Cursor = System.Windows.Forms.Cursors.Default
             Ridimensiona()
             Close_rrcd()
+            CalcolaTotali()
             Exit Sub
         End If
         Do While rrcd0.EOF = False
