@@ -87,6 +87,7 @@ Partial Class ChiusuraPatrimonialiC
     ' The balance grid is filled only when a contact is chosen; otherwise DataGrid2 keeps whatever
     ' it was bound to before.
     If IsNt(C_Contatto) = False Then
+      DataGrid2.DataSource = Nothing
       sql = "select "
       sql = sql & vbCrLf & "  progetti.titolobreve, "
       sql = sql & vbCrLf & "  E.Città as Competenza,"
@@ -192,7 +193,7 @@ Partial Class ChiusuraPatrimonialiC
 
     ' The range is counted back from the end of the select list, so adding a column after badge
     ' moves the last hidden column.
-    For i = 10 To DataGrid1.Columns.Count - 4
+    For i = 10 To DataGrid1.Columns.Count - 5
       DataGrid1.Columns(i).Visible = False
     Next
 
