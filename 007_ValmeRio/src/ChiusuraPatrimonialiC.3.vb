@@ -21,7 +21,7 @@ Partial Class ChiusuraPatrimonialiC
         sql = sql & vbCrLf & " where "
         sql = sql & vbCrLf & " idconto= " & rrcd0.Fields("idconto").Value
         sql = sql & vbCrLf & " and idProgettoRendiconto = " & 10000001
-        If Not IsNt(C_SedeCompetenza) Then sql = sql & vbCrLf & " and IdSedeCompetenza = " & C_SedeCompetenza
+        If Not IsNt(C_Sede) Then sql = sql & vbCrLf & " and IdSedeCompetenza = " & C_Sede
         If Not IsNt(C_SedeAmm) Then sql = sql & vbCrLf & " and IdSedeamm = " & C_SedeAmm
         If Not IsNt(C_Valuta) Then sql = sql & vbCrLf & " and IdValuta = " & C_Valuta
         sql = sql & vbCrLf & " and DataReport between   " & MinoreStringaData(F_DataBilancio) & " and  " & StringaData(CDate(Data.Text))
