@@ -45,15 +45,14 @@ Partial Friend Class ChiusuraPatrimonialiC
 		' A failing statement from here on is skipped and execution carries on with the next one.
 		With rrcd3
 			' Pre-check: if any ticked row (Spunta = -1) fails the date check, the handler leaves
-			' before anything is posted. C_ProgettoTemp is used only to name that project in the
-			' message.
+			' before anything is posted. C_ProgettoTemp is the row's project, used for the check
+			' and to name that project in the message.
 			.Open(StringaExportDataGrid1, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 			Do While .EOF = False
 				C_ProgettoTemp = .Fields("idprogettorendiconto").Value
 
-				' The check uses whatever Id_Progetto holds at this point, since the assignment to
-				' 10000001 comes further down.
-				If .Fields("Spunta").Value = -1 And ControllaDate(CDate(DataReg.Text), CDate(DataReg.Text), Id_Progetto, 0) = False Then _
+				' The check uses the row's own project, not the global Id_Progetto.
+				If .Fields("Spunta").Value = -1 And ControllaDate(CDate(DataReg.Text), CDate(DataReg.Text), C_ProgettoTemp, 0) = False Then _
 					MsgBox(S_WrongDate & " " & CaricaValore("Progetti", "titolobreve", "id", C_ProgettoTemp)) : DataReg.Focus() : .Close() : Exit Sub
 
 				.MoveNext()
@@ -149,6 +148,7 @@ Partial Friend Class ChiusuraPatrimonialiC
 	End Sub
 
 	Private Sub Command1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command1.Click
+		If IsNt(DataReg.Text) Or IsDate(DataReg.Text) = False Then Errore = True : MsgBox(S_WrongDate) : DataReg.Focus() : Exit Sub
 		' No On Error Resume Next is active yet, so a failure opening or reading rrcd3 raises out
 		' of this handler.
 		With rrcd3
@@ -267,10 +267,10 @@ Partial Friend Class ChiusuraPatrimonialiC
 			SalvaSC = True
 			SalvaSA = False
 			ITA = "Conservo la sede Amministrativa?"
-			ENG = "Should I keep Competence office?"
-			ESP = "Debo mantener Competencia oficina? "
-			POR = "Devo manter Competência escritório? "
-			FRA = "Gardez Bureau compétence?"
+			ENG = "Should I keep Administrative office?"
+			ESP = "Debo mantener la oficina Administrativa? "
+			POR = "Devo manter escritório Administrativo? "
+			FRA = "Gardez Bureau administratif?"
 			' SalvaSA was set False just above, so answering No keeps it False.
 			If MsgBox(S_Ask, MsgBoxStyle.Question + MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then SalvaSA = True
 			ProgressBar1.Visible = True
