@@ -24,7 +24,7 @@ Partial Friend Class ChiusuraPatrimonialiC
         If IsNothing.IsNt(DataReg.Text) Or Not IsDate(DataReg.Text) Then
             ApriDbSede.Errore = True
             MsgBox(S_WrongDate())
-            Data.Focus()
+            DataReg.Focus()
             Exit Sub
         End If
 
@@ -55,7 +55,7 @@ Partial Friend Class ChiusuraPatrimonialiC
             ' recordset that is still open cannot be opened again.
             Do While Not .EOF
                 C_ProgettoTemp = !idprogettorendiconto
-                If !Spunta = -1 And ControllaDate(CDate(DataReg.Text), CDate(DataReg.Text), Id_Progetto, 0) = False Then
+                If !Spunta = -1 And ControllaDate(CDate(DataReg.Text), CDate(DataReg.Text), C_ProgettoTemp, 0) = False Then
                     MsgBox(S_WrongDate() & " " & CaricaValore("Progetti", "titolobreve", "id", C_ProgettoTemp))
                     DataReg.Focus()
                     .Close()
@@ -175,7 +175,7 @@ Partial Friend Class ChiusuraPatrimonialiC
             .Open(StringaExportDataGrid1, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
             Do While Not .EOF
                 C_ProgettoTemp = !idprogettorendiconto
-                If !Spunta = -1 And ControllaDate(CDate(DataReg.Text), CDate(DataReg.Text), Id_Progetto, 0) = False Then
+                If !Spunta = -1 And ControllaDate(CDate(DataReg.Text), CDate(DataReg.Text), C_ProgettoTemp, 0) = False Then
                     MsgBox(S_WrongDate() & " " & CaricaValore("Progetti", "titolobreve", "id", C_ProgettoTemp))
                     DataReg.Focus()
                     .Close()
@@ -272,7 +272,7 @@ Partial Friend Class ChiusuraPatrimonialiC
             .Open(StringaExportDataGrid1, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
             Do While Not .EOF
                 C_ProgettoTemp = !idprogettorendiconto
-                If !Spunta = -1 And ControllaDate(CDate(DataReg.Text), CDate(DataReg.Text), Id_Progetto, 0) = False Then
+                If !Spunta = -1 And ControllaDate(CDate(DataReg.Text), CDate(DataReg.Text), C_ProgettoTemp, 0) = False Then
                     MsgBox(S_WrongDate() & " " & CaricaValore("Progetti", "titolobreve", "id", C_ProgettoTemp))
                     DataReg.Focus()
                     .Close()
