@@ -26,6 +26,7 @@ Partial Class ChiusuraPatrimonialiC
 								.Select(0, Len(.Text))
 							End With 
 							DataReg.Focus()
+							Exit Sub
 						Else 
 							DataReg.Text = Val_Data
 							Id_Progetto = 10000001
@@ -64,6 +65,7 @@ Partial Class ChiusuraPatrimonialiC
 								.Select(0, Len(.Text))
 							End With 
 							DataReg.Focus()
+							Exit Sub
 						Else 
 							DataReg.Text = Val_Data
 							Id_Progetto = 10000001
