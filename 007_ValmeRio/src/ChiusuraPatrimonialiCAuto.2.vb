@@ -80,9 +80,8 @@ Partial Friend Class ChiusuraPatrimonialiCAuto
 ChkLunghezze:
         Apri_Cs()
         Dim DataSet1 As DataTable = New DataTable 'creating dataset
-        ' From here any error jumps back to ChkLunghezze, which reopens the connection and runs
-        ' the whole query and grid binding again.
-        On Error GoTo ChkLunghezze
+        ' From here any error jumps to ErrQuery, which reports it and closes the connection.
+        On Error GoTo ErrQuery
         Command01 = cs.CreateCommand
         Command01.CommandText = sql
         ' Keeps the executed SQL text for exporting the grid.
@@ -178,6 +177,10 @@ ChkLunghezze:
             DataGrid1.Rows(PosDgv1).Selected = True
         End If
         On Error Resume Next
+        Exit Sub
+ErrQuery:
+        MsgBox(Err.Description)
+        Cs_close(cs, Command01)
 
     End Sub
 End Class
