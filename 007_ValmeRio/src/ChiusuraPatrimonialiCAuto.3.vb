@@ -501,9 +501,14 @@ Partial Friend Class ChiusuraPatrimonialiCAuto
 
 ErrorHandler:
 		MsgBox(Err.Description)
-		' Any error shows its description and execution resumes at the next statement, so a failed
-		' field write or update does not stop the remaining rows or the link record from being
-		' written.
-		Resume Next
+		' Any error shows its description and stops the routine: the pending row is cancelled and
+		' the recordsets are closed, so no further rows or link record are written.
+		Resume Annulla
+Annulla:
+		On Error Resume Next
+		rrcd4.CancelUpdate()
+		rrcd4.Close()
+		rrcd1.CancelUpdate()
+		rrcd1.Close()
 	End Sub
 End Class
