@@ -54,7 +54,7 @@ Partial Friend Class ChiusuraPatrimonialiCAuto
             ApriDbSede.Errore = True
 
             MsgBox(S_WrongDate)
-            Data.Focus()
+            DataReg.Focus()
             Exit Sub
         End If
 
@@ -75,7 +75,7 @@ Partial Friend Class ChiusuraPatrimonialiCAuto
         End If
 
 ' From here on, runtime errors are skipped and execution continues with the next statement,
-' including inside the loop.
+' until the loop starts.
 On Error Resume Next
         If IsNt(DataGrid1.Rows.Count) Then
             Exit Sub
@@ -113,6 +113,7 @@ On Error Resume Next
         PosizioneBarra = 0
 
         rrcd0.MoveFirst()
+On Error GoTo ErroreChiusura
         Do While Not rrcd0.EOF
 
 
@@ -193,7 +194,12 @@ prossimo2:
         Prepara_inserimento()
         CalcolaTotali()
         Ridimensiona()
+        Exit Sub
 
+ErroreChiusura:
+        MsgBox(Err.Description)
+        Close_rrcd()
+        ProgressBar1.Visible = False
 
     End Sub
 
@@ -247,8 +253,8 @@ On Error Resume Next
             DataCombo2.Text = CaricaValore("conti", "ContoReport + ' ' + NomeConto", "idconto", C_Conto)
 
         End If
-        ' The list is ordered by name, while the text shown for the current account is still built
-        ' with the code first.
+        ' The list is ordered by name, and the text shown for the current account is built
+        ' with the name first as well.
         If eventArgs.KeyCode = 119 And eventArgs.Shift = 0 Then ' F8 da conto piano
             sql = "SELECT     P.IdConto, P.NomeConto + ' ' +  P.ContoReport AS nomeconto"
             sql = sql + vbCrLf & " FROM conti AS P "
@@ -257,7 +263,7 @@ On Error Resume Next
             sql = sql + vbCrLf & " order by  P.NomeConto + ' ' +  P.ContoReport"
             CaricaCB(DataCombo2, sql, "nomeconto", "IdConto")
 On Error Resume Next
-            DataCombo2.Text = CaricaValore("conti", "ContoReport + ' ' + NomeConto", "idconto", C_Conto)
+            DataCombo2.Text = CaricaValore("conti", "NomeConto + ' ' + ContoReport", "idconto", C_Conto)
         End If
 
 
@@ -331,7 +337,7 @@ On Error Resume Next
             CaricaCB(DataCombo2, sql, "nomeconto", "IdConto")
 
 On Error Resume Next
-            DataCombo2.Text = CaricaValore("conti", "ContoReport + ' ' + NomeConto", "idconto", C_Conto)
+            DataCombo2.Text = CaricaValore("conti", "NomeConto + ' ' + ContoReport", "idconto", C_Conto)
 
         End If
 
