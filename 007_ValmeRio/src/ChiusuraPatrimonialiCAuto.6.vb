@@ -36,7 +36,7 @@ Partial Class ChiusuraPatrimonialiCAuto
         With rrcd30
             .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
-            If .EOF = False Then
+            If .EOF = False AndAlso Not IsDBNull(.Fields("saldoeuro").Value) Then
                 SaldoOng.Text = FormatNumber(.Fields("saldoeuro").Value, 2)
             End If
             ' rrcd30 must be closed before it is reopened below.
@@ -66,7 +66,7 @@ Partial Class ChiusuraPatrimonialiCAuto
         With rrcd30
             .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
-            If .EOF = False Then
+            If .EOF = False AndAlso Not IsDBNull(.Fields("saldoeuro").Value) Then
                 saldoProgetti.Text = FormatNumber(.Fields("saldoeuro").Value, 2)
             End If
             .Close()
