@@ -183,7 +183,7 @@ Partial Class ChiusuraPatrimonialiCAuto
                 .Fields("C_Comp").Value = F_CountidContoComp(DataComodo, CDate(Data.Text), .Fields("IdSedeCompetenza").Value, .Fields("idconto").Value, .Fields("idContatto").Value)
                 .Fields("min_comp").Value = F_MinCompidConto(DataComodo, CDate(Data.Text), .Fields("IdSedeCompetenza").Value, .Fields("idconto").Value, .Fields("idContatto").Value)
                 .Fields("C_Amm").Value = F_CountidContoAmm(DataComodo, CDate(Data.Text), .Fields("IdSedeAmm").Value, .Fields("idconto").Value, .Fields("idContatto").Value)
-                .Fields("Min_Amm").Value = F_MinAmmidConto(DataComodo, CDate(Data.Text), .Fields("IdSedeCompetenza").Value, .Fields("idconto").Value, .Fields("idContatto").Value)
+                .Fields("Min_Amm").Value = F_MinAmmidConto(DataComodo, CDate(Data.Text), .Fields("IdSedeAmm").Value, .Fields("idconto").Value, .Fields("idContatto").Value)
 
                 ' The signed total is split into two non-negative columns. Zero or negative goes
                 ' to prelievi as its absolute value, so -250 gives prelievi 250 and depositi 0.
