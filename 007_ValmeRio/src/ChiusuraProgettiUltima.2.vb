@@ -3,7 +3,9 @@ Partial Friend Class ChiusuraProgettiUltima
     Inherits System.Windows.Forms.Form
 
     Private Sub Ridimensiona()
-        On Error Resume Next
+        ' After a posting the form is reset with no closing date, and the grid is only cleared.
+        If IsNt(DataChiusura.Text) Then DataGrid5.DataSource = Nothing : Exit Sub
+        On Error GoTo ErroreRidimensiona
 
         NomeTabella = VerificaEsistenzaBudget.F_TabBudget(C_Progetto)
 
@@ -127,6 +129,10 @@ Partial Friend Class ChiusuraProgettiUltima
 
 
         DataGrid5.Visible = True
+        Exit Sub
+
+ErroreRidimensiona:
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
 
     End Sub
 
