@@ -17,7 +17,7 @@ Partial Class ChiusuraProgettiUltima
         Dim NumeroTransazione As Double
         Dim Somma As Double
         DataRegistrazione1 = DateSerial(Year(DataChiusura.Text), Month(DataChiusura.Text), Day(DataChiusura.Text) + 1)
-        If IsNothing.IsNt(CreditoTotale.Text) = True And IsNothing.IsNt(QuotaPl.Text) = True And IsNothing.IsNt(QuotaDonor.Text) = True And IsNothing.IsNt(QuotaTerzi.Text) = True And IsNothing.IsNt(QuotaAltriF.Text) = True And IsNothing.IsNt(QuotaPl.Text) = True Then
+        If IsNothing.IsNt(CreditoTotale.Text) = True And IsNothing.IsNt(QuotaPl.Text) = True And IsNothing.IsNt(QuotaDonor.Text) = True And IsNothing.IsNt(QuotaTerzi.Text) = True And IsNothing.IsNt(QuotaAltriF.Text) = True And IsNothing.IsNt(QuotaOng.Text) = True Then
             GoTo errore1
         End If
         ' Every row below carries this NumeroTransazione, which makes them one double-entry
@@ -153,6 +153,7 @@ Partial Class ChiusuraProgettiUltima
 
             rrcd4.Update()
         End If
+        Somma = 0
         Somma = QuotaPl.Text + 0
         If IsNothing.IsNt(Somma) = False Then
             rrcd4.AddNew()
@@ -201,6 +202,7 @@ Partial Class ChiusuraProgettiUltima
 
             rrcd4.Update()
         End If
+        Somma = 0
         Somma = QuotaTerzi.Text + 0
         If IsNothing.IsNt(Somma) = False Then
             rrcd4.AddNew()
@@ -352,7 +354,7 @@ Partial Class ChiusuraProgettiUltima
 ' This label is reached both after the last row and from every jump above, so the cleanup always
 ' runs.
 errore1:
-        rrcd4.Close()
+        If rrcd4.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd4.Close()
         ' Errors in the cleanup are ignored so that the form is always reset.
         On Error Resume Next
         ' This is called once with the shared transaction number and Id_SedeGlobale, after all
