@@ -94,7 +94,7 @@ Partial Friend Class ChiusuraProgettiUltima
 		' From here on, a failed lookup does not stop the method, so the combos are still shown
 		' and enabled.
 		On Error Resume Next
-		DCBItemPL.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_ContoTerzi)
+		DCBItemPL.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_ContoPL)
 		DCBItemD.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_ContoDonor)
 		DCBItemT.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_ContoTerzi)
 		DcBitemAF.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_ContoAltriF)
@@ -117,14 +117,14 @@ Partial Friend Class ChiusuraProgettiUltima
 	
 	Private Sub DCBItemPl_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DCBItemPL.SelectionChangeCommitted
 		If DCBItemPL.SelectedValue Is Nothing Then Exit Sub
-		C_ContoTerzi = DCBItemPL.SelectedValue
+		C_ContoPL = DCBItemPL.SelectedValue
 		DCBItemPL.Text = DCBItemPL.GetItemText(DCBItemPL.SelectedItem)
 		If IsNt(QuotaTerzi.Text) Then
 			QuotaTerzi.Text = F_FondoData(0, C_Progetto, CDate(DataChiusura.Text), C_ContoTerzi)
 		End If
 		If Not IsNt(C_ContoPL) Then
 			Variabile_passaggio = C_ContoPL
-			Variabile_passaggio1 = Conto_Collegato(C_ContoTerzi)
+			Variabile_passaggio1 = Conto_Collegato(C_ContoPL)
 			' Same check as for the donor. On failure the third-party contact is cleared and the
 			' contact combo stays untouched.
 			If Not IdContoLeggi(Variabile_passaggio, Variabile_passaggio1) Then
