@@ -77,7 +77,7 @@ Partial Friend Class ChiusuraProgettiUltima
 		End If
 		' The extension date fills the closing date only when the box is empty, so a date the user
 		' typed is kept.
-		If IsNt(DataChiusura.Text) = True Then
+		If IsNt(DataChiusura.Text) = True AndAlso Not IsNt(rrcd0.Fields("IdDateProroga").Value) Then
 			DataChiusura.Text = DateSerial(Year(rrcd0.Fields("IdDateProroga").Value), Month(rrcd0.Fields("IdDateProroga").Value), Day(rrcd0.Fields("IdDateProroga").Value))
 		End If
 		rrcd0.Close()
