@@ -6,10 +6,10 @@ Partial Class ChiusuraProgettiiBilancio
 
     Private Sub EsportaInExcel()
 
-        ' Only emptiness is checked here. The text must also parse as a date, because CDate
+        ' Emptiness is checked here, and the text must also parse as a date, because CDate
         ' converts it in every subquery.
-        If IsNothing.IsNt(DataInizio.Text) Then Exit Sub
-        If IsNothing.IsNt(DataChiusura.Text) Then Exit Sub
+        If IsNothing.IsNt(DataInizio.Text) OrElse Not IsDate(DataInizio.Text) Then Exit Sub
+        If IsNothing.IsNt(DataChiusura.Text) OrElse Not IsDate(DataChiusura.Text) Then Exit Sub
         Dim wbarray() As Integer
         Dim Nome_File As String
         Nome_File = NomeFolderTemp & "\ChiusuraProgettiiBilancio2018.xlsx"
