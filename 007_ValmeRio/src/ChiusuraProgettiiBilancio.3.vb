@@ -263,10 +263,12 @@ salta:
 
         Exit Sub
 errore_aggiornamento_tabella:
-        ' Any error shows its message and then resumes at the next statement, so the loop goes on
-        ' with the later groups.
+        ' Any error shows its message, drops the row still being written and stops the closing,
+        ' so no later group is processed.
         MsgBox(Err.Description)
-        Resume Next
+        If rrcd4.EditMode <> 0 Then rrcd4.CancelUpdate()
+        If rs.State <> 0 Then rs.Close()
+        Close_rrcd()
 
 
     End Sub
