@@ -46,6 +46,10 @@ Partial Friend Class ChiusuraProgettiiBilancio
 
         On Error GoTo errore
         rrcd2.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+        If rrcd2.State <> ObjectStateEnum.adStateOpen Then
+            rrcd4.Close()
+            Exit Sub
+        End If
 
         Do While rrcd2.EOF = False
             ' Reset for each project so the previous project's total never carries over. Projects
@@ -127,6 +131,10 @@ Partial Friend Class ChiusuraProgettiiBilancio
             ' message box.
             On Error GoTo errore
             rrcd4.Update()
+            If rrcd4.EditMode = EditModeEnum.adEditAdd Then
+                rrcd4.CancelUpdate()
+                GoTo Prossimo
+            End If
 
             'scrivo ora il conto proventi
 
@@ -210,6 +218,7 @@ errore:
     ''' </summary>
     Private Sub Command1_Click(eventSender As System.Object, eventArgs As System.EventArgs) Handles Command1.Click
         If IsNt(DataChiusura.Text) Then Exit Sub
+        If IsDate(DataChiusura.Text) = False Then Exit Sub
 
         Me.Cursor = System.Windows.Forms.Cursors.AppStarting
         Me.Enabled = False
@@ -251,6 +260,7 @@ errore:
     ''' Closes specific accounts. Data is reloaded only when the user confirms.
     ''' </summary>
     Private Sub Command3_Click(eventSender As System.Object, eventArgs As System.EventArgs) Handles Command3.Click
+        If IsDate(DataChiusura.Text) = False Then Exit Sub
 
         Me.Cursor = System.Windows.Forms.Cursors.AppStarting
         Me.Enabled = False
@@ -278,6 +288,7 @@ errore:
     ''' Closes balance accounts after the same date check as the other buttons.
     ''' </summary>
     Private Sub Command4_Click(eventSender As System.Object, eventArgs As System.EventArgs) Handles Command4.Click
+        If IsDate(DataChiusura.Text) = False Then Exit Sub
         Me.Cursor = System.Windows.Forms.Cursors.AppStarting
         Me.Enabled = False
 
