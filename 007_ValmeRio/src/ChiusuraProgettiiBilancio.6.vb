@@ -78,7 +78,7 @@ Partial Friend Class ChiusuraProgettiiBilancio
 		sql = sql & vbCrLf & " or "
 		sql = sql & vbCrLf & " partitadoppia.idconto =" & Id_ContoProventiCParte
 		sql = sql & vbCrLf & " or "
-		sql = sql & vbCrLf & " partitadoppia.idconto =" & Id_ContoProventiCParte
+		sql = sql & vbCrLf & " partitadoppia.idconto =" & Id_ContoContributiPrivatiVincolati
 		sql = sql & vbCrLf & " ) "
 
 		Rec = rrcd1
