@@ -370,6 +370,8 @@ Partial Friend Class ChiusuraProgettiiBilancio
             sql = sql & vbCrLf & "               FROM          TmpChiusuraPYear" & NomePc & ""
             sql = sql & vbCrLf & "               WHERE      "
             sql = sql & vbCrLf & "              (TmpChiusuraPYear" & NomePc & ".idprogetto = TmpChiusura" & NomePc & ".IDProgetto) "
+            sql = sql & vbCrLf & "              AND (TmpChiusuraPYear" & NomePc & ".IdAreaBil = TmpChiusura" & NomePc & ".IdAreaBil) "
+            sql = sql & vbCrLf & "              AND (TmpChiusuraPYear" & NomePc & ".CoFin = TmpChiusura" & NomePc & ".CoFin) "
             sql = sql & vbCrLf & ") "
 
 
