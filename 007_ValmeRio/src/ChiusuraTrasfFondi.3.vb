@@ -14,11 +14,11 @@ Partial Friend Class ChiusuraTrasfFondi
         sql = "update " & NomeTabellaC_Trasf & " set spunta = 0"
         EseguiSqlComm(sql)
         On Error Resume Next
-        RidimensionaC_Trasf()
-        ' The boxes are forced to 0.00 after the reload, replacing the sums it computed.
+        ' The boxes are set to 0.00 before the reload, which then writes the sums it computes.
         TDareC_Trasf.Text = FormatNumber(0, 2)
         TAvereC_Trasf.Text = FormatNumber(0, 2)
         BalanceC_Trasf.Text = FormatNumber(0, 2)
+        RidimensionaC_Trasf()
 EsciSubito:
     End Sub
 
@@ -152,10 +152,11 @@ EsciSubito:
                         .SelectionLength = Len(.Text)
                         .Focus()
                     End With
+                    Exit Sub
                 Else
                     DataTransazione.Text = Val_Data
                     If Not ControllaDate(CDate(DataTransazione.Text), CDate(DataTransazione.Text), C_Progetto, 0) Then
-                        MsgBox(S_WrongDate) : DataFine.Focus() : Exit Sub
+                        MsgBox(S_WrongDate) : DataTransazione.Focus() : Exit Sub
                     End If
                 End If
                 DescrizioneC_Trasf.Focus()
@@ -380,6 +381,7 @@ EsciSubito:
         Dim Colname As String = DataGridC_Trasf.Columns(e.ColumnIndex).Name
         Select Case LCase(Colname)
             Case "spunta"
+                If e.RowIndex < 0 Then Exit Sub
                 Dim flag As Integer = ControllaCheckCell(DataGridC_Trasf, e.ColumnIndex)
                 ' The scroll position and row are saved before the reload so RidimensionaC_Trasf
                 ' can bring the user back to the same place.
