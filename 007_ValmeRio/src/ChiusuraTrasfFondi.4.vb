@@ -31,8 +31,8 @@ Partial Class ChiusuraTrasfFondi
         sql = sql & vbCrLf & ") "
         EseguiSqlComm(sql)
 
-        ' Only projects with entries on the sends account get a row here, so a project with
-        ' receipts alone never appears.
+        ' Projects with entries on either account get a row here; Inviato sums the sends
+        ' account only.
         sql = "INSERT INTO  " & NomeTabellaC_Trasf & "("
         sql = sql & vbCrLf & "  IdProgetto"
         sql = sql & vbCrLf & " ,  Inviato"
@@ -41,7 +41,7 @@ Partial Class ChiusuraTrasfFondi
         sql = sql & vbCrLf & ") "
         sql = sql & vbCrLf & " SELECT"
         sql = sql & vbCrLf & " p.IdProgettorendiconto"
-        sql = sql & vbCrLf & ",  SUM(p.EuroDepositi - p.EuroPrelievi) AS [SaldoEuro]"
+        sql = sql & vbCrLf & ",  SUM(CASE WHEN p.idconto = " & F_ContoInvii() & " THEN p.EuroDepositi - p.EuroPrelievi ELSE 0 END) AS [SaldoEuro]"
         sql = sql & vbCrLf & ",  0"
         sql = sql & vbCrLf & ",  0"
         sql = sql & vbCrLf & " from partitadoppia P inner join conti on conti.idconto = P.idconto "
@@ -63,6 +63,7 @@ Partial Class ChiusuraTrasfFondi
 
         sql = sql & vbCrLf & " and   ("
         sql = sql & vbCrLf & "  p.idconto = " & F_ContoInvii()
+        sql = sql & vbCrLf & "  OR p.idconto = " & F_ContoTransfers()
         sql = sql & vbCrLf & ")"
 
         sql = sql & vbCrLf & " GROUP BY "
@@ -72,7 +73,7 @@ Partial Class ChiusuraTrasfFondi
         cn.Execute(sql)
 
         ' Ricevuto is withdrawals minus deposits, the opposite sign to Inviato, so matching sends
-        ' and receipts give equal values. It correlates on IdProgetto only, without the office
+        ' and receipts give equal values. It correlates on IdProgetto and applies the office
         ' filter, and projects with no transfer entries get NULL.
         sql = "UPDATE " & NomeTabellaC_Trasf & " SET  Ricevuto ="
         sql = sql & vbCrLf & " ( SELECT"
@@ -84,6 +85,12 @@ Partial Class ChiusuraTrasfFondi
 
         sql = sql & vbCrLf & " and "
         sql = sql & vbCrLf & " idprogettorendiconto =" & NomeTabellaC_Trasf & ".IdProgetto"
+
+        'ed x la sede
+        If Not IsNt(C_Sede) Then
+            sql = sql & vbCrLf & " and "
+            sql = sql & vbCrLf & " idsedecompetenza = " & C_Sede
+        End If
 
         sql = sql & vbCrLf & " and p.idconto = " & F_ContoTransfers()
 
