@@ -37,14 +37,15 @@ Partial Class ChiusuraTrasfFondi
         End With
         If IsNt(EuroInviatiC_Trasf) Then
         Else
-            ' This query excludes currency 1001 and returns both the euro total and the currency
+            ' This query excludes currency 1001 and returns one row per currency with both the euro total and the currency
             ' total. The currency total feeds the importo columns and the euro total feeds the
             ' euro columns of the first pair.
-            sql = "select sum(Eurodepositi-europrelievi) as Importo,sum(importodepositi-importoprelievi) as ImportoV"
+            sql = "select sum(Eurodepositi-europrelievi) as Importo,sum(importodepositi-importoprelievi) as ImportoV,idValuta"
             sql = sql & vbCrLf & " from partitadoppia"
             sql = sql & vbCrLf & " where (idconto = " & F_ContoInvii() & ")" & " and not idValuta = 1001"
             sql = sql & vbCrLf & " and  idprogettorendiconto  = " & DataGridC_Trasf.Rows(DataGridC_Trasf.CurrentRow.Index).Cells.Item("idprogetto").Value
             sql = sql & vbCrLf & " and datatransazione < " & MinoreStringaData(CDate(DataFine.Text))
+            sql = sql & vbCrLf & " group by idValuta"
             rrcd1.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
             Do While Not rrcd1.EOF
 
@@ -107,10 +108,9 @@ Partial Class ChiusuraTrasfFondi
                 rrcd4.Fields.Item("idconto").Value = F_ContoInvii()
                 ' IdGruppo is derived from idconto, so idconto must be assigned first.
                 rrcd4.Fields.Item("IdGruppo").Value = Conto_Collegato(rrcd4.Fields.Item("idconto").Value)
-                ' On Error Resume Next stays in force from here to the end of the method. Any
-                ' later statement that raises an error, including Open and Update, is skipped and
-                ' the next one runs. The repeated statements further down change nothing once this
-                ' one has run.
+                ' On Error Resume Next stays in force from here until the On Error GoTo 0 below. Any
+                ' statement in between that raises an error is skipped and the next one runs. The
+                ' repeated statements further down do the same for their own rows.
                 On Error Resume Next
                 rrcd4.Fields.Item("DValuta").Value = 0
                 rrcd4.Fields.Item("AValuta").Value = 0
@@ -125,6 +125,7 @@ Partial Class ChiusuraTrasfFondi
                 ' zero, the same as the two assignments above.
                 rrcd4.Fields.Item("DValuta").Value = rrcd4.Fields.Item("importodepositi").Value * 0
                 rrcd4.Fields.Item("AValuta").Value = rrcd4.Fields.Item("importoprelievi").Value * 0
+                On Error GoTo 0
                 rrcd4.Fields.Item("Darerendiconto").Value = 0
                 rrcd4.Fields.Item("AvereRendiconto").Value = 0
                 rrcd4.Update()
@@ -182,6 +183,7 @@ Partial Class ChiusuraTrasfFondi
                 End If
                 rrcd4.Fields.Item("DValuta").Value = rrcd4.Fields.Item("importodepositi").Value * 0
                 rrcd4.Fields.Item("AValuta").Value = rrcd4.Fields.Item("importoprelievi").Value * 0
+                On Error GoTo 0
                 rrcd4.Fields.Item("Darerendiconto").Value = 0
                 rrcd4.Fields.Item("AvereRendiconto").Value = 0
                 rrcd4.Update()
@@ -249,6 +251,7 @@ Partial Class ChiusuraTrasfFondi
                 rrcd4.Fields.Item("importoprelievi").Value = rrcd4.Fields.Item("europrelievi").Value
                 rrcd4.Fields.Item("DValuta").Value = rrcd4.Fields.Item("importodepositi").Value * 0
                 rrcd4.Fields.Item("AValuta").Value = rrcd4.Fields.Item("importoprelievi").Value * 0
+                On Error GoTo 0
                 rrcd4.Fields.Item("Darerendiconto").Value = 0
                 rrcd4.Fields.Item("AvereRendiconto").Value = 0
                 rrcd4.Update()
@@ -299,6 +302,7 @@ Partial Class ChiusuraTrasfFondi
                 rrcd4.Fields.Item("importoprelievi").Value = rrcd4.Fields.Item("europrelievi").Value
                 rrcd4.Fields.Item("DValuta").Value = rrcd4.Fields.Item("importodepositi").Value * 0
                 rrcd4.Fields.Item("AValuta").Value = rrcd4.Fields.Item("importoprelievi").Value * 0
+                On Error GoTo 0
                 rrcd4.Fields.Item("Darerendiconto").Value = 0
                 rrcd4.Fields.Item("AvereRendiconto").Value = 0
                 rrcd4.Update()
@@ -308,6 +312,7 @@ Partial Class ChiusuraTrasfFondi
 
                 sql = "select * from partitadoppia where idtransazione =0"
                 rrcd4.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+                rrcd4.Close()
                 rrcd1.MoveNext()
             Loop
             rrcd1.Close()
@@ -390,6 +395,7 @@ Partial Class ChiusuraTrasfFondi
         End If
         rrcd4.Fields.Item("DValuta").Value = rrcd4.Fields.Item("importodepositi").Value * 0
         rrcd4.Fields.Item("AValuta").Value = rrcd4.Fields.Item("importoprelievi").Value * 0
+        On Error GoTo 0
         rrcd4.Fields.Item("Darerendiconto").Value = 0
         rrcd4.Fields.Item("AvereRendiconto").Value = 0
         rrcd4.Update()
@@ -446,6 +452,7 @@ Partial Class ChiusuraTrasfFondi
         End If
         rrcd4.Fields.Item("DValuta").Value = rrcd4.Fields.Item("importodepositi").Value * 0
         rrcd4.Fields.Item("AValuta").Value = rrcd4.Fields.Item("importoprelievi").Value * 0
+        On Error GoTo 0
         rrcd4.Fields.Item("Darerendiconto").Value = 0
         rrcd4.Fields.Item("AvereRendiconto").Value = 0
         rrcd4.Update()
@@ -454,6 +461,7 @@ Partial Class ChiusuraTrasfFondi
         P_AggiornaLoco(iii, Id_SedeGlobale)
 
         rrcd4.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+        rrcd4.Close()
 
     End Sub
 
