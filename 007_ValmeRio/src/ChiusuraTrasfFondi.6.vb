@@ -7,13 +7,13 @@ Partial Class ChiusuraTrasfFondi
             Exit Sub
         End If
 
-        ' From here on a failing statement is skipped, so each step still runs if an earlier one
-        ' raises an error.
+        ' A failing DROP is skipped, so the table is still built when it does not exist yet.
         On Error Resume Next
 
         ' The table is rebuilt on every print, so it holds only current rows.
         sql = "DROP TABLE GridTrasferimentoFondi "
         EseguiSqlComm(sql)
+        On Error GoTo ErroreStampa
 
 
         sql = "CREATE TABLE GridTrasferimentoFondi ("
@@ -24,7 +24,7 @@ Partial Class ChiusuraTrasfFondi
         sql += vbCrLf & ",  Spunta Bit not NULL default '0' "
         sql += vbCrLf & ",  Chiuso Bit not NULL default '0' "
         sql += vbCrLf & ") "
-        EseguiSqlComm(sql)
+        cn.Execute(sql)
 
         sql = "INSERT INTO GridTrasferimentoFondi ("
         sql += vbCrLf & "  Progetto"
@@ -47,15 +47,20 @@ Partial Class ChiusuraTrasfFondi
         sql += vbCrLf & " order by "
         sql += vbCrLf & "  Titolobreve "
 
-        EseguiSqlComm(sql)
+        cn.Execute(sql)
 
 
         ' CREA COLLEGAMENTO
+        On Error Resume Next
 
         CollegaTabelleLinked.RefreshLinksNew()
 
         ' The links are refreshed first so the report reads the rebuilt table.
         GestioneAccess.AccessReport(Percorso_db, "GridTrasferimentoFondi", 2)
+        Exit Sub
+
+ErroreStampa:
+        MsgBox("Error - " & Err.Description)
 
     End Sub
 
