@@ -155,8 +155,8 @@ Partial Friend Class ChiusuraProgettiUltima
 		If Asc(e.KeyChar) = 13 Then
 			If Not IsNt(C_ContoPL) Then
 				DCBItemPL.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_ContoPL)
-				Variabile_passaggio = C_ContoTerzi
-				Variabile_passaggio1 = Conto_Collegato(C_ContoTerzi)
+				Variabile_passaggio = C_ContoPL
+				Variabile_passaggio1 = Conto_Collegato(C_ContoPL)
 				If Not IdContoLeggi(Variabile_passaggio, Variabile_passaggio1) Then
 					C_ContattoTerzi = 0
 					QuotaPl.Focus()
