@@ -266,7 +266,7 @@ errore:
         '=====================================================================================
         'Viene Usato come Conto di giro
         '=====================================================================================
-        DCBItemPL.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_ContoTerzi)
+        DCBItemPL.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_ContoPL)
         DCBItemD.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_ContoDonor)
         DCBItemT.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_ContoTerzi)
         DcBitemAF.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_ContoAltriF)
