@@ -85,6 +85,7 @@ EsciSubito:
                     .SelectionLength = Len(.Text)
                     .Focus()
                 End With
+                Exit Sub
             Else
                 DataTransazione.Text = Val_Data
                 If IsNt(C_Sede) Then Exit Sub
