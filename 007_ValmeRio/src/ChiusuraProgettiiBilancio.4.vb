@@ -170,6 +170,7 @@ Partial Class ChiusuraProgettiiBilancio
         On Error GoTo errore
 
         rr.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+        If rr.State <> ADODB.ObjectStateEnum.adStateOpen Then Exit Sub
         Do While rr.EOF = False
             ' Overwrites the shared TotaleSpeseEuro for each project, converting the Double result
             ' to Decimal.
