@@ -82,6 +82,8 @@ Public Class ChiusureMaschereTests
         Dim f = Chiusura("30/06/2024")
         Assert.Equal("1.000,00", Controllo(f, "CreditoTotale").Text)
         Assert.Equal(1, CType(Controllo(f, "DataGrid5"), DataGridView).Rows.Cast(Of DataGridViewRow).Count(Function(r) Not r.IsNewRow))
+        ' The partner's share box emptied posts no partner row (the donor's 600 was posted again).
+        Controllo(f, "QuotaPl").Text = ""
         Clic(f, "Command1")
         Dim numero = Azienda.Sql(Ditta.Db, "select max(numerotransazione) from partitadoppia where idprogettorendiconto = 10000002 and DataTransazione = @p0", New Date(2024, 6, 30)).Rows(0)(0)
         ' The receivable leaves on credit; the donor's and the other funds' shares enter on debit.
