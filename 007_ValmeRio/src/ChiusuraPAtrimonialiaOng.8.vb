@@ -15,7 +15,7 @@ Partial Friend Class ChiusuraPAtrimonialiaOng
             Dim desc As String
             ImportoDepo = DataGridCPO.Rows(e.RowIndex).Cells("Importodepositi").Value
             desc = DataGridCPO.Rows(e.RowIndex).Cells("descrizione").Value
-            If Not (IsNt(ImportoDepo)) And Not (ImportoDepo Like "euro") Then
+            If Not (IsNt(ImportoDepo)) And Not (LCase(desc) Like "euro") Then
                 ' The converted amount goes to the double-clicked row, e.RowIndex.
                 DataGridCPO.Rows(e.RowIndex).Cells("Eurodepositi").Value = CambioUIC(desc, ImportoDepo, DataFine.Text)
             End If
@@ -27,7 +27,7 @@ Partial Friend Class ChiusuraPAtrimonialiaOng
             Dim desc As String
             ImportoPreli = DataGridCPO.Rows(e.RowIndex).Cells("importoprelievi").Value
             desc = DataGridCPO.Rows(e.RowIndex).Cells("descrizione").Value
-            If Not (IsNt(ImportoPreli)) And Not (ImportoPreli Like "euro") Then
+            If Not (IsNt(ImportoPreli)) And Not (LCase(desc) Like "euro") Then
                 DataGridCPO.Rows(e.RowIndex).Cells("Europrelievi").Value = CambioUIC(desc, ImportoPreli, DataFine.Text)
             End If
         End If
