@@ -30,7 +30,7 @@ Partial Friend Class ChiusuraPAtrimonialiaOng
             Exit Sub
         End If
 
-        If IsNt(DataReg.Text) Then
+        If IsNt(DataReg.Text) Or Not IsDate(DataReg.Text) Then
             DataReg.Focus()
             Errore = True
             MsgBox(S_SelProj())
@@ -102,7 +102,7 @@ Partial Friend Class ChiusuraPAtrimonialiaOng
 
             Exit Sub
         End If
-        If IsNt(DataReg.Text) Then
+        If IsNt(DataReg.Text) Or Not IsDate(DataReg.Text) Then
             DataReg.Focus()
             Errore = True
             MsgBox(S_SelProj())
@@ -268,7 +268,7 @@ ErroreCPO8:
             DescrizioneCPO.Focus()
             Exit Sub
         End If
-        If IsNt(DataReg.Text) Then
+        If IsNt(DataReg.Text) Or Not IsDate(DataReg.Text) Then
             DataReg.Focus()
             Errore = True
             MsgBox(S_SelProj())
@@ -390,7 +390,7 @@ ErroreCPO10:
             DescrizioneCPO.Focus()
             Exit Sub
         End If
-        If IsNt(DataReg.Text) Then
+        If IsNt(DataReg.Text) Or Not IsDate(DataReg.Text) Then
             DataReg.Focus()
             Errore = True
             MsgBox(S_SelProj())

@@ -29,7 +29,7 @@ Partial Friend Class ChiusuraPAtrimonialiaOng
 
             Exit Sub
         End If
-        If IsNt(DataReg.Text) Then
+        If IsNt(DataReg.Text) Or Not IsDate(DataReg.Text) Then
             DataReg.Focus()
             Errore = True
             MsgBox(S_SelProj)
