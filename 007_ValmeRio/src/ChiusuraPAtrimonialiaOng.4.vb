@@ -155,6 +155,9 @@ Partial Friend Class ChiusuraPAtrimonialiaOng
             rrcd0.MoveFirst()
         End If
 
+        Inizio = 0
+        Fine = 0
+
         While rrcd0.EOF = False
             ' From here to the end of the procedure a runtime error stops the run and is shown,
             ' and the series update and reload are not done.
@@ -321,6 +324,9 @@ ErroreCPO8:
             rrcd0.MoveFirst()
         End If
 
+        Inizio = 0
+        Fine = 0
+
         While rrcd0.EOF = False
             On Error GoTo ErroreCPO10
 
@@ -441,6 +447,9 @@ ErroreCPO10:
         End If
         Tbloutput1 = "select * from partitadoppia where idtransazione =0"
         rrcd4.Open(Tbloutput1, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+
+        Inizio = 0
+        Fine = 0
 
         While rrcd0.EOF = False
             On Error GoTo ErroreCPO11

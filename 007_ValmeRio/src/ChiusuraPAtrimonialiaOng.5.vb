@@ -69,6 +69,9 @@ Partial Friend Class ChiusuraPAtrimonialiaOng
             PassiBarra = ProgressBar1.Maximum / rrcd0.RecordCount
             rrcd0.MoveFirst()
         End If
+        Inizio = 0
+        Fine = 0
+
         Do While Not rrcd0.EOF
 
             On Error Resume Next
