@@ -217,6 +217,12 @@ Partial Friend Class ChiusuraPatrimoniali
         'Controllo se le date ricadono all'interno dell'esercizio inserito.
 
         rrcdVerifica = rrcd3
+        If IsNt(DataReg.Text) Or IsDate(DataReg.Text) = False Then
+            Errore = True
+            MsgBox(S_WrongDate)
+            DataReg.Focus()
+            Exit Sub
+        End If
         rrcdVerifica.Open(StringaExportDataGrid1, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
         Do Until rrcdVerifica.EOF = True
@@ -372,6 +378,12 @@ Partial Friend Class ChiusuraPatrimoniali
         'Controllo se le date ricadono all'interno dell'esercizio inserito.
 
         rrcdVerifica = rrcd3
+        If IsNt(DataReg.Text) Or IsDate(DataReg.Text) = False Then
+            Errore = True
+            MsgBox(S_WrongDate)
+            DataReg.Focus()
+            Exit Sub
+        End If
         rrcdVerifica.Open(StringaExportDataGrid1, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
         Do Until rrcdVerifica.EOF = True
