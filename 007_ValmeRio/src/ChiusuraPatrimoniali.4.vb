@@ -46,13 +46,13 @@ Partial Friend Class ChiusuraPatrimoniali
         rrcdVerifica.Open(StringaExportDataGrid1, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
         ' Any checked row that fails the date check stops the whole run before anything is posted.
-        ' C_ProgettoTemp only names that row's project in the message.
+        ' Each ticked row is checked against its own project, C_ProgettoTemp, which the message names.
         Do Until rrcdVerifica.EOF = True
 
             C_ProgettoTemp = rrcdVerifica.Fields("idprogettorendiconto").Value
 
             ' Spunta = -1 marks a checked row; unchecked rows are never date-checked.
-            If rrcdVerifica.Fields("Spunta").Value = -1 And ControllaDate(CDate(DataReg.Text), CDate(DataReg.Text), Id_Progetto, 0) = False Then
+            If rrcdVerifica.Fields("Spunta").Value = -1 And ControllaDate(CDate(DataReg.Text), CDate(DataReg.Text), C_ProgettoTemp, 0) = False Then
 
 
                 MsgBox(S_WrongDate & " " & CaricaValore("Progetti", "titolobreve", "id", C_ProgettoTemp))
@@ -227,7 +227,7 @@ Partial Friend Class ChiusuraPatrimoniali
 
         Do Until rrcdVerifica.EOF = True
             C_ProgettoTemp = rrcdVerifica.Fields("idprogettorendiconto").Value
-            If rrcdVerifica.Fields("Spunta").Value = -1 And ControllaDate(CDate(DataReg.Text), CDate(DataReg.Text), Id_Progetto, 0) = False Then
+            If rrcdVerifica.Fields("Spunta").Value = -1 And ControllaDate(CDate(DataReg.Text), CDate(DataReg.Text), C_ProgettoTemp, 0) = False Then
                 MsgBox(S_WrongDate & " " & CaricaValore("Progetti", "titolobreve", "id", C_ProgettoTemp))
                 DataReg.Focus()
                 rrcdVerifica.Close()
@@ -388,7 +388,7 @@ Partial Friend Class ChiusuraPatrimoniali
 
         Do Until rrcdVerifica.EOF = True
             C_ProgettoTemp = rrcdVerifica.Fields("idprogettorendiconto").Value
-            If rrcdVerifica.Fields("Spunta").Value = -1 And ControllaDate(CDate(DataReg.Text), CDate(DataReg.Text), Id_Progetto, 0) = False Then
+            If rrcdVerifica.Fields("Spunta").Value = -1 And ControllaDate(CDate(DataReg.Text), CDate(DataReg.Text), C_ProgettoTemp, 0) = False Then
                 MsgBox(S_WrongDate & " " & CaricaValore("Progetti", "titolobreve", "id", C_ProgettoTemp))
                 DataReg.Focus()
                 rrcdVerifica.Close()

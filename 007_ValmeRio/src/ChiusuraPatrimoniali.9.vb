@@ -212,7 +212,7 @@ Partial Friend Class ChiusuraPatrimoniali
             .Open(StringaExportDataGrid1, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
             Do While .EOF = False
                 C_ProgettoTemp = .Fields("idprogettorendiconto").Value
-                If .Fields("Spunta").Value = -1 And ControllaDate(CDate(DataReg.Text), CDate(DataReg.Text), Id_Progetto, 0) = False Then
+                If .Fields("Spunta").Value = -1 And ControllaDate(CDate(DataReg.Text), CDate(DataReg.Text), C_ProgettoTemp, 0) = False Then
                     MsgBox(S_WrongDate & " " & CaricaValore("Progetti", "titolobreve", "id", C_ProgettoTemp))
                     DataReg.Focus() : .Close() : Return False
                 End If
