@@ -85,7 +85,7 @@ Partial Friend Class ChiusuraPatrimoniali
         ElseIf IsNt(DataReg.Text) Or IsDate(DataReg.Text) = False Then
             Errore = True
             MsgBox(S_WrongDate)
-            Data.Focus()
+            DataReg.Focus()
             Exit Sub
         End If
 
@@ -254,7 +254,7 @@ Partial Friend Class ChiusuraPatrimoniali
         ElseIf IsNt(DataReg.Text) Or IsDate(DataReg.Text) = False Then
             Errore = True
             MsgBox(S_WrongDate)
-            Data.Focus()
+            DataReg.Focus()
             Exit Sub
 
         End If
@@ -269,7 +269,7 @@ Partial Friend Class ChiusuraPatrimoniali
         ElseIf IsNt(DataReg.Text) Or IsDate(DataReg.Text) = False Then
             Errore = True
             MsgBox(S_WrongDate)
-            Data.Focus()
+            DataReg.Focus()
             Exit Sub
         End If
 
@@ -416,7 +416,7 @@ Partial Friend Class ChiusuraPatrimoniali
         ElseIf IsNt(DataReg.Text) Or IsDate(DataReg.Text) = False Then
             Errore = True
             MsgBox(S_WrongDate)
-            Data.Focus()
+            DataReg.Focus()
             Exit Sub
         End If
 

@@ -151,7 +151,7 @@ uscita:
         ElseIf IsNt(DataReg.Text) Or IsDate(DataReg.Text) = False Then
             Errore = True
             MsgBox(S_WrongDate)
-            Data.Focus()
+            DataReg.Focus()
         Else
             On Error Resume Next
             Ridimensiona()

@@ -147,7 +147,7 @@ Partial Friend Class ChiusuraPatrimoniali
         Fine = 0
         If IsNt(Descrizione.Text) Then Errore = True : Descrizione.Focus() : Exit Sub
         If IsNt(Data.Text) Or IsDate(Data.Text) = False Then Errore = True : MsgBox(S_WrongDate) : Data.Focus() : Exit Sub
-        If IsNt(DataReg.Text) Or IsDate(DataReg.Text) = False Then Errore = True : MsgBox(S_WrongDate) : Data.Focus() : Exit Sub
+        If IsNt(DataReg.Text) Or IsDate(DataReg.Text) = False Then Errore = True : MsgBox(S_WrongDate) : DataReg.Focus() : Exit Sub
 
         On Error Resume Next
         If Not DateAperte() Then Exit Sub
