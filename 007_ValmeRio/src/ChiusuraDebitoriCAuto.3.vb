@@ -12,8 +12,9 @@ Partial Friend Class ChiusuraDebitoriCAuto
         ' Nothing is written only when both Euro and importo test true with IsNt. If just one
         ' does, all four lines are still created.
         If IsNt(Euro) And IsNt(importo) Then Exit Sub
-        ' The handler shows the message and then resumes at the next statement. A failing field or
-        ' update therefore does not stop the rest of the lines or the link row.
+        ' The handler shows the message, drops the line being written and hands the error back to
+        ' the caller. A failing field or update therefore stops the rest of the lines and the link
+        ' row.
         On Error GoTo Errore_Form_Load
         ' The first pair of rows is written under the value iii holds after this call. The second
         ' call before the second pair gives those rows their own number.
@@ -480,6 +481,7 @@ Errore_Form_Load:
 
         MsgBox(Err.Description)
 
-        Resume Next
+        rrcd4.CancelUpdate()
+        Err.Raise(Err.Number, Err.Source, Err.Description)
     End Sub
 End Class
