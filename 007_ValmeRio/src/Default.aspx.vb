@@ -130,6 +130,7 @@ Partial Friend Class ChiusuraDebitoriCAuto
             Tbloutput1 = "select * from partitadoppia where idtransazione =0"
             rrcd4.Open(Tbloutput1, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             While rrcd0.EOF = False
+                Err.Clear()
 
                 C_Valuta = 1001
                 C_Progetto = rrcd0.Fields("idProgettorendiconto").Value
@@ -183,9 +184,10 @@ ProssimoReg:
                 ProgressBar1.Value = CInt(PosizioneBarra)
 
 
-                ' Every flagged row is deleted once it has been visited, including rows skipped by
-                ' the jump to ProssimoReg, so a completed run leaves no row with spunta = 1.
-                rrcd0.Delete(ADODB.AffectEnum.adAffectCurrent)
+                ' Every flagged row that raised no error is deleted once it has been visited,
+                ' including rows skipped by the jump to ProssimoReg, so a second run does not
+                ' handle it again.
+                If Err.Number = 0 Then rrcd0.Delete(ADODB.AffectEnum.adAffectCurrent)
                 rrcd0.MoveNext()
 
 
