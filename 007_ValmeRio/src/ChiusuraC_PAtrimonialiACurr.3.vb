@@ -229,7 +229,7 @@ DataGridViewContentAlignment.MiddleRight
         If IsNt(C_Conto) = True Then Exit Sub
         If DataGridGV Is Nothing Then Exit Sub
         If IsNt(DataGridGV.Rows.Count) = True Then Exit Sub
-        If IsNt(PosDgv1GV) = True Then Exit Sub
+        If e.RowIndex < 0 Then Exit Sub
 
         Dim colName As String = DataGridGV.Columns(e.ColumnIndex).Name
         Select Case LCase(colName)
