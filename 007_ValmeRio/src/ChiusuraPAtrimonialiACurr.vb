@@ -1265,13 +1265,12 @@ L0:
         sql &= vbCrLf & " From valute V"
         sql &= vbCrLf & " INNER JOIN Partitadoppia P on P.idValuta = V.id"
         sql &= vbCrLf & " Where "
-        sql &= vbCrLf & " ( P.idProgettorendiconto = " & C_Progetto
+        sql &= vbCrLf & " (( P.idProgettorendiconto = " & C_Progetto
         If Not IsNt(C_Sede) Then sql &= vbCrLf & " AND P.idSedeamm =" & C_Sede
 
-        ' AND binds tighter than OR, so currency 1001 is always listed unless it is the origin
-        ' currency. Project currencies are listed even when one equals the origin. GROUP BY
-        ' removes the repeats produced by the join.
-        sql &= vbCrLf & ") OR  V.id = 1001 "
+        ' Currency 1001 is always listed, and the origin currency never is. GROUP BY removes the
+        ' repeats produced by the join.
+        sql &= vbCrLf & ") OR  V.id = 1001) "
         sql &= vbCrLf & " And not V.id = " & C_ValutaOr
         sql &= vbCrLf & " GROUP BY "
         sql &= vbCrLf & " V.id "
