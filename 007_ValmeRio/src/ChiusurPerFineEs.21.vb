@@ -72,7 +72,7 @@ Partial Friend Class ChiusurPerFineEs
         ' one row per currency.
         sql = sql & vbCrLf & " INNER JOIN Partitadoppia P on P.idValuta = V.id"
         sql = sql & vbCrLf & " Where "
-        sql = sql & vbCrLf & " ( P.idconto = " & C_ContoF
+        sql = sql & vbCrLf & " (( P.idconto = " & C_ContoF
         If IsNt(C_Sede) = False Then
             sql = sql & vbCrLf & " AND (P.idSedecompetenza =" & C_Sede
             sql = sql & vbCrLf & " OR P.idSedeAmm =" & C_Sede & ")"
@@ -84,7 +84,7 @@ Partial Friend Class ChiusurPerFineEs
         End If
         ' Currency 1001 is offered even without postings for the account, unless it is the origin
         ' currency.
-        sql = sql & vbCrLf & ") OR  V.id = 1001 "
+        sql = sql & vbCrLf & ") OR  V.id = 1001) "
         sql = sql & vbCrLf & " And not V.id = " & C_ValutaOr
         sql = sql & vbCrLf & " GROUP BY "
         sql = sql & vbCrLf & " V.id "
