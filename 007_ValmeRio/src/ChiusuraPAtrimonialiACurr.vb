@@ -633,6 +633,7 @@ Partial Friend Class ChiusuraPAtrimonialiACurr
                 If Not valida Then
                     DataReg.Select(0, Len(DataReg.Text))
                     DataReg.Focus()
+                    GoTo L0
                 Else
 
                     DataReg.Text = Val_Data
