@@ -156,7 +156,7 @@ Partial Friend Class ChiusuraPatrimonialiC
 			Do While .EOF = False
 				C_ProgettoTemp = .Fields("idprogettorendiconto").Value
 
-				If .Fields("Spunta").Value = -1 And ControllaDate(CDate(DataReg.Text), CDate(DataReg.Text), Id_Progetto, 0) = False Then
+				If .Fields("Spunta").Value = -1 And ControllaDate(CDate(DataReg.Text), CDate(DataReg.Text), C_ProgettoTemp, 0) = False Then
 					MsgBox(S_WrongDate & " " & CaricaValore("Progetti", "titolobreve", "id", C_ProgettoTemp))
 					DataReg.Focus() : .Close() : Exit Sub
 				End If
@@ -242,7 +242,7 @@ Partial Friend Class ChiusuraPatrimonialiC
 			Do While .EOF = False
 				C_ProgettoTemp = .Fields("idprogettorendiconto").Value
 
-				If .Fields("Spunta").Value = -1 And ControllaDate(CDate(DataReg.Text), CDate(DataReg.Text), Id_Progetto, 0) = False Then _
+				If .Fields("Spunta").Value = -1 And ControllaDate(CDate(DataReg.Text), CDate(DataReg.Text), C_ProgettoTemp, 0) = False Then _
 					MsgBox(S_WrongDate & " " & CaricaValore("Progetti", "titolobreve", "id", C_ProgettoTemp)) : DataReg.Focus() : .Close() : Exit Sub
 
 				.MoveNext()
