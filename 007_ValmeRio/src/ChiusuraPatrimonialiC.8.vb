@@ -165,7 +165,7 @@ Partial Friend Class ChiusuraPatrimonialiC
         If IsNothing.IsNt(DataReg.Text) Or Not IsDate(DataReg.Text) Then
             ApriDbSede.Errore = True
             MsgBox(S_WrongDate())
-            Data.Focus()
+            DataReg.Focus()
             Exit Sub
         End If
 
@@ -262,7 +262,7 @@ Partial Friend Class ChiusuraPatrimonialiC
         If IsNothing.IsNt(DataReg.Text) Or Not IsDate(DataReg.Text) Then
             ApriDbSede.Errore = True
             MsgBox(S_WrongDate())
-            Data.Focus()
+            DataReg.Focus()
             Exit Sub
         End If
 
