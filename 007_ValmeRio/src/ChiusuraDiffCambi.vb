@@ -411,7 +411,7 @@ Errore:
         If IsNt(DataReg.Text) Or Not IsDate(DataReg.Text) Then
             Errore = True
             Call MsgBox(S_WrongDate(), MsgBoxStyle.OkOnly)
-            Data.Focus()
+            DataReg.Focus()
             Exit Sub
         End If
         If IsNt(Data.Text) Or Not IsDate(Data.Text) Then
