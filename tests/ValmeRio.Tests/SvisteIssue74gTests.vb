@@ -32,9 +32,10 @@ Public Class SvisteIssue74gTests
 
     ''' <summary>A supplier owed 300 on the NGO and owing 300 on Pozzi Kenya, whose books are locked
     ''' up to 31/12/2024: his balances are listed with their project's title (its column was
-    ''' hidden with the ids), and closing them on that date is refused, naming the project, and
-    ''' posts nothing (the check took the project in Id_Progetto, so the balance of the locked
-    ''' project was closed).</summary>
+    ''' hidden with the ids), closing them without a registration date asks for it (the date's
+    ''' conversion failed out of the button's handler), and closing them on that date is refused,
+    ''' naming the project, and posts nothing (the check took the project in Id_Progetto, so the
+    ''' balance of the locked project was closed).</summary>
     <Fact>
     Public Sub LaChiusuraDiUnContattoControllaIlProgettoDiOgniSaldo()
         Azienda.Sql(Ditta.Db, "insert into contatti (IdContatto, NomeSocietà) values (7400, @p0)", "Fornitore 74")
@@ -47,6 +48,9 @@ Public Class SvisteIssue74gTests
         Scegli(f, "DataCombo2", 7400)
         Assert.True(CType(Controllo(f, "DataGrid1"), DataGridView).Columns("titolobreve").Visible)
         Controllo(f, "Descrizione").Text = "Compensazione Fornitore 74"
+        ' Without a registration date the closing asks for it.
+        Controllo(f, "DataReg").Text = ""
+        Assert.Contains(CStr(Azienda.Chiama("ModuleTraduzioni", "S_WrongDate")), Clic(f, "Command1"))
         Controllo(f, "DataReg").Text = "31/12/2024"
         Dim messaggi = Clic(f, "Command1")
         Assert.Contains(CStr(Azienda.Chiama("ModuleTraduzioni", "S_WrongDate")) & " Pozzi Kenya", messaggi)
