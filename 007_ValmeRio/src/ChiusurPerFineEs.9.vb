@@ -77,8 +77,8 @@ contoFdoRischiCambioP.Text = "Fdo Rischi Cambi Pass." & CaricaValore("Conti", "C
             rrcd0.Close()
         End If
 
-        ' Only the last On Error GoTo is in force, so errors before L1 go to L6, which clears the
-        ' error and rebuilds the INSERT from L0.
+        ' Only the last On Error GoTo is in force, so errors before L1 go to L6, which shows the
+        ' error and ends the run.
         On Error GoTo L7
         On Error GoTo L6
 L0:
@@ -320,8 +320,9 @@ L5:
         Err.Clear()
         Exit Sub
 L6:
+        MsgBox(Err.Number & " " & Err.Description)
         Err.Clear()
-        Resume L0
+        Exit Sub
 L7:
         MsgBox(Err.Description)
         Resume Next
