@@ -11,8 +11,8 @@ Partial Module GestioneBilanci
     ''' source row. rrcd4 is closed on exit, so it must be reopened before the next call.
     ''' </summary>
     Public Sub ChiudiGConti(ByVal C_ContoCCG As Double, ByRef importo As Double, ByRef Euro As Double, ByRef data As Date, ByRef DataReg As Date, ByRef descrizione As String, ByVal Nome As String, ByRef nr_record As Double, ByRef Inizio As Integer, ByRef Fine As Integer)
-        ' Any error shows its message and then continues with the next statement, so the remaining
-        ' steps still run after a failed one.
+        ' Any error shows its message, stops the posting and passes the error on to the caller,
+        ' which keeps the row for a later run.
         On Error GoTo False1
 
         ' Both journal lines and the link record use iii as their transaction number after this
@@ -267,8 +267,17 @@ Partial Module GestioneBilanci
 
         Exit Sub
 False1:
+        Dim exErr As Exception = Err.GetException()
         MsgBox(Err.Description)
-        Resume Next
+        If rrcd4.State = ADODB.ObjectStateEnum.adStateOpen Then
+            If rrcd4.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
+            rrcd4.Close()
+        End If
+        If rrcd1.State = ADODB.ObjectStateEnum.adStateOpen Then
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        Throw exErr
     End Sub
 
 End Module
