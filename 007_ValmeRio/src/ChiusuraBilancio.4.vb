@@ -292,7 +292,7 @@ Partial Friend Class ChiusuraBilancio
                             sql &= vbCrLf & " idconto = " & .Fields("idconto").Value
                             EseguiSqlComm(sql)
                             sql = "update  "
-                            sql += vbCrLf & " BilancioRiassuntoDettagliato set IdAreaBil = 1"
+                            sql += vbCrLf & " BilancioRiassuntoDettagliato set IdAreaBil = 2"
                             sql += vbCrLf & " where "
                             sql &= vbCrLf & " idconto = " & .Fields("idconto").Value
                             EseguiSqlComm(sql)
@@ -303,7 +303,7 @@ Partial Friend Class ChiusuraBilancio
                             sql &= vbCrLf & " idconto = " & .Fields("idconto").Value
                             EseguiSqlComm(sql)
                             sql = "update  "
-                            sql += vbCrLf & " BilancioRiassuntoDettagliato set IdAreaBil = 1"
+                            sql += vbCrLf & " BilancioRiassuntoDettagliato set IdAreaBil = 2"
                             sql += vbCrLf & " where "
                             sql &= vbCrLf & " idconto = " & .Fields("idconto").Value
                             EseguiSqlComm(sql)
@@ -314,7 +314,7 @@ Partial Friend Class ChiusuraBilancio
                             sql &= vbCrLf & " idconto = " & .Fields("idconto").Value
                             EseguiSqlComm(sql)
                             sql = "update  "
-                            sql += vbCrLf & " BilancioRiassuntoDettagliato set IdAreaBil = 1"
+                            sql += vbCrLf & " BilancioRiassuntoDettagliato set IdAreaBil = 3"
                             sql += vbCrLf & " where "
                             sql &= vbCrLf & " idconto = " & .Fields("idconto").Value
                             EseguiSqlComm(sql)
@@ -325,7 +325,7 @@ Partial Friend Class ChiusuraBilancio
                             sql &= vbCrLf & " idconto = " & .Fields("idconto").Value
                             EseguiSqlComm(sql)
                             sql = "update  "
-                            sql += vbCrLf & " BilancioRiassuntoDettagliato set IdAreaBil = 1"
+                            sql += vbCrLf & " BilancioRiassuntoDettagliato set IdAreaBil = 3"
                             sql += vbCrLf & " where "
                             sql &= vbCrLf & " idconto = " & .Fields("idconto").Value
                             EseguiSqlComm(sql)
