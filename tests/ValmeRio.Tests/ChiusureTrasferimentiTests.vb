@@ -310,11 +310,13 @@ Public Class ChiusureTests
         ' The accounts of the closing in the Sitgen table: opening (1), economic closing (2), result
         ' of the year (3, 4), balance-sheet closing (5); an expense paid by the bank in 2024.
         For Each conto In {New Object() {301, "Apertura", 1, 5}, New Object() {302, "Chiusura economica", 2, 5}, New Object() {303, "Avanzo economico", 3, 1},
-                           New Object() {304, "Avanzo patrimoniale", 4, 2}, New Object() {305, "Chiusura patrimoniale", 5, 5}, New Object() {400, "Affitti", 0, 1}}
+                           New Object() {304, "Avanzo patrimoniale", 4, 2}, New Object() {305, "Chiusura patrimoniale", 5, 5}, New Object() {400, "Affitti", 0, 1}, New Object() {410, "Immobili", 0, 1}}
             Azienda.Sql(db, "insert into conti (IdConto, NomeConto, ContoReport, IdChiave, IdProgetto, IdGruppoCoge, IdMastro, IDTipoConto) values (@p0, @p1, @p2, @p2, 10000001, 52, @p3, 1)", conto(0), conto(1), "Z." & CStr(conto(0)), conto(3))
             If CInt(conto(2)) > 0 Then Azienda.Sql(db, "insert into TabellaContiUtili (ID, IDConto, Description) values (@p0, @p1, @p2)", conto(2), conto(0), conto(1))
         Next
-        For Each riga In {New Object() {400, 300, 0}, New Object() {100, 0, 300}}
+        ' The detailed summary puts a ledger 1 account of group A.1.2 in area 2, as AreaBilOng does.
+        Azienda.Sql(db, "update conti set idgruppi = 'A.1.2' where IdConto = 410")
+        For Each riga In {New Object() {400, 300, 0}, New Object() {100, 0, 300}, New Object() {410, 50, 0}, New Object() {400, 0, 50}}
             Azienda.Sql(db, "insert into partitadoppia (NumeroTransazione, IdSede, DataTransazione, DataReport, IdConto, IdGruppo, IdProgetto, IdProgettoRendiconto, IdValuta, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi, Description, IdSedeCompetenza) values (900, 1, @p0, @p0, @p1, 52, 10000001, 10000001, 1001, @p2, @p3, @p2, @p3, @p4, 1)", New Date(2024, 5, 10), riga(0), riga(1), riga(2), "Affitto")
         Next
         ' Funds sent to the branch in 2024, which makes the company's transaction counter.
@@ -335,5 +337,6 @@ Public Class ChiusureTests
         Assert.Equal("100:0 200:0 210:0 220:0 400:0", saldi(New Date(2024, 1, 1), New Date(2024, 12, 31)))
         Assert.Equal("100:-1300 200:1000 210:-1000 220:1000", saldi(New Date(2025, 1, 1), New Date(2025, 1, 1)))
         Assert.Contains(CStr(Azienda.Chiama("ModuleTraduzioni", "S_SalvoPn")), registra)
+        Assert.Equal({"2 2"}, Azienda.Sql(db, "select distinct d.idareabil, a.idareabil from BilancioRiassuntoDettagliato d inner join AreaBilOng a on a.idconto = d.idconto where d.idconto = 410").Rows.Cast(Of DataRow).Select(Function(r) r(0) & " " & r(1)))
     End Sub
 End Class
