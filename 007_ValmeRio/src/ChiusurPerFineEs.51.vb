@@ -109,9 +109,9 @@ Partial Class ChiusurPerFineEs
         ' C_Progetto is concatenated as a number, so the HAVING compares it numerically.
         cmd += vbCrLf & " HAVING ((( P.idprogettorendiconto)=" & C_Progetto & "))"
 
-        ' UNION, not UNION ALL, so any two rows that match in every column, Saldo included,
-        ' collapse into one row of the view.
-        cmd += vbCrLf & " UNION " ' inizio progetto 1 avanzi
+        ' UNION ALL, not UNION, so two rows that match in every column, Saldo included, both
+        ' stay in the view.
+        cmd += vbCrLf & " UNION ALL " ' inizio progetto 1 avanzi
         cmd += vbCrLf & " SELECT "
         cmd += vbCrLf & "P.IsoValuta , "
         cmd += vbCrLf & "'" & DataIni & "' as Inizio , "
@@ -194,7 +194,7 @@ Partial Class ChiusurPerFineEs
         cmd += vbCrLf & ", GruppiCogeRiclCee.conto"
         cmd += vbCrLf & " HAVING ((( P.idprogettorendiconto)=" & C_Progetto & "))"
 
-        cmd += vbCrLf & " UNION"
+        cmd += vbCrLf & " UNION ALL"
         cmd += vbCrLf & " SELECT "
 
         cmd += vbCrLf & "P.IsoValuta , "
