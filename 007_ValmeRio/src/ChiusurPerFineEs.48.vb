@@ -153,6 +153,7 @@ L0:
 
         If DataGridDiffC Is Nothing Then Exit Sub
         If IsNt(DataGridDiffC.Rows.Count) Then Exit Sub
+        If e.RowIndex < 0 Then Exit Sub
         Dim NomeColonna As String
         Dim controllo As Integer
         With DataGridDiffC
