@@ -461,6 +461,7 @@ ProssimoRecord1:
         On Error Resume Next
         If DataGridDif2 Is Nothing Then Exit Sub
         If IsNt(DataGridDif2.Rows.Count) = True Then Exit Sub
+        If e.RowIndex < 0 Then Exit Sub
 
         Dim NomedelCampo As String
 
