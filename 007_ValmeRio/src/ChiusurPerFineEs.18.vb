@@ -203,6 +203,7 @@ Partial Friend Class ChiusurPerFineEs
         On Error Resume Next
         If DataGridGV Is Nothing Then Exit Sub
         If (IsNothing.IsNt(DataGridGV.Rows.Count)) Then Exit Sub
+        If e.RowIndex < 0 Then Exit Sub
         PosStart1GV = DataGridGV.FirstDisplayedScrollingRowIndex
         PosDgv1GV = DataGridGV.CurrentRow.Index
 
