@@ -281,6 +281,7 @@ Partial Friend Class ChiusurPerFineEs
 
         If DataGridCPO Is Nothing Then Exit Sub
         If IsNt(DataGridCPO.Rows.Count) Then Exit Sub
+        If e.RowIndex < 0 Then Exit Sub
 
         PosStartCPO1 = DataGridCPO.FirstDisplayedScrollingRowIndex
         PosDgvCPO1 = DataGridCPO.CurrentRow.Index
