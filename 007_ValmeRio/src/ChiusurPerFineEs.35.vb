@@ -6,6 +6,7 @@ Partial Class ChiusurPerFineEs
         On Error Resume Next
         If DataGridCheckF Is Nothing Then Exit Sub
         If IsNt(DataGridCheckF.Rows.Count) Then Exit Sub
+        If e.RowIndex < 0 Then Exit Sub
         Dim ColName As String = DataGridCheckF.Columns(e.ColumnIndex).Name
         'Cambia record beta
         Select Case LCase(ColName)
