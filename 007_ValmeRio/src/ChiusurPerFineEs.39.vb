@@ -440,6 +440,7 @@ PROSEGUI:
 
         If DataGridRisc Is Nothing Then Exit Sub
         If IsNt(DataGridRisc.Rows.Count) Then Exit Sub
+        If e.RowIndex < 0 Then Exit Sub
 
 
         Dim num1 As Integer
