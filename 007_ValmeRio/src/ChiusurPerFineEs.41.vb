@@ -299,6 +299,7 @@ Partial Friend Class ChiusurPerFineEs
 
         If DataGridCApp Is Nothing Then Exit Sub
         If IsNothing.IsNt(DataGridCApp.Rows.Count) = True Then Exit Sub
+        If e.RowIndex < 0 Then Exit Sub
 
         Select Case LCase(DataGridCApp.Columns(e.ColumnIndex).Name)
 
