@@ -73,6 +73,7 @@ Partial Friend Class ChiusurPerFineEs
         On Error Resume Next
         If DataGridCCG Is Nothing Then Exit Sub
         If IsNt(DataGridCCG.Rows.Count) Then Exit Sub
+        If e.RowIndex < 0 Then Exit Sub
         Dim ColRif As String = DataGridCCG.Columns.Item(e.ColumnIndex).Name
         ' Only the "sel" column toggles the tick, in any letter case. Clicks on other cells are
         ' ignored here.
