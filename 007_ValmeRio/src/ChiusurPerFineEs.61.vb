@@ -246,6 +246,7 @@ Errore:
         On Error Resume Next
         If DataGrGaOng1 Is Nothing Then Exit Sub
         If IsNothing.IsNt(DataGrGaOng1.Rows.Count) Then Exit Sub
+        If e.RowIndex < 0 Then Exit Sub
         Dim NomeVariabileColonna As String
         NomeVariabileColonna = DataGrGaOng1.Columns(e.ColumnIndex).Name
         Select Case NomeVariabileColonna
