@@ -12,6 +12,7 @@ Partial Friend Class ChiusurPerFineEs
 
         If DataGridChiusuraEvdarex Is Nothing Then Exit Sub
         If IsNt(DataGridChiusuraEvdarex.Rows.Count) Then Exit Sub
+        If e.RowIndex < 0 Then Exit Sub
 
         Dim NomeColonna As String
         Dim Conto As Integer
