@@ -2,8 +2,8 @@ Partial Friend Class Avvia_Bilanci
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Recreates the view EstrazioneBilancioProgetto as three SELECTs joined by UNION, which also
-    ''' drops duplicate rows. The first takes mastri 1 and 4 through the project areas, the second
+    ''' Recreates the view EstrazioneBilancioProgetto as three SELECTs joined by UNION ALL, which
+    ''' keeps duplicate rows. The first takes mastri 1 and 4 through the project areas, the second
     ''' takes mastri 1 and 4 of project 10000001 through the organisation areas, and the third takes
     ''' mastri 2, 3 and above 4 from the start of the financial year. If any argument fails IsNt,
     ''' nothing runs.
@@ -150,7 +150,7 @@ Partial Friend Class Avvia_Bilanci
 
         ' Rows of project 10000001 grouped by the organisation areas. The LEFT JOIN keeps groups
         ' that have no GruppiCogeRiclCee row, and conto is null for them.
-        Sql = Sql & vbCrLf & " UNION  SELECT "
+        Sql = Sql & vbCrLf & " UNION ALL SELECT "
         Sql = Sql & vbCrLf & "'" & Replace(IsoValuta, "'", "''") & "' as IsoValuta , "
         Sql = Sql & vbCrLf & "'" & DataIni & "' as Inizio , "
         Sql = Sql & vbCrLf & "'" & DataFin & "' as Fine , "
@@ -300,7 +300,7 @@ Partial Friend Class Avvia_Bilanci
 
         ' Mastri 2, 3 and above 4 are not filtered by project id in WHERE. Only HAVING limits them
         ' to C_Progetto.
-        Sql = Sql & vbCrLf & " UNION  SELECT "
+        Sql = Sql & vbCrLf & " UNION ALL SELECT "
         Sql = Sql & vbCrLf & "'" & Replace(IsoValuta, "'", "''") & "' as IsoValuta , "
         Sql = Sql & vbCrLf & "'" & DataIni & "' as Inizio , "
         Sql = Sql & vbCrLf & "'" & DataFin & "' as Fine , "
