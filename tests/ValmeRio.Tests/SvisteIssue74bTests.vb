@@ -4,8 +4,9 @@ Imports Xunit
 
 ''' <summary>
 ''' Slips of issue 74 in the year-end closing (ChiusurPerFineEs): the project credits' work table
-''' (CaricaChiusureCPr_Cr), whose rows per office each summed every office, and the NGO costs' work
-''' table (CaricaChiusureCaONG), which left out a cost account with no euro balance.
+''' (CaricaChiusureCPr_Cr), whose rows per office each summed every office, the NGO costs' work
+''' table (CaricaChiusureCaONG), which left out a cost account with no euro balance, and the
+''' project report's view (StampaBilancioProgettoValutaReport), which merged equal rows.
 ''' </summary>
 Public Class SvisteIssue74bTests
     Inherits Contabilita
@@ -15,10 +16,11 @@ Public Class SvisteIssue74bTests
         MyBase.New(ditta)
     End Sub
 
-    ''' <summary>A line of the Nairobi project (10000002) in KES on 10 June 2024.</summary>
-    Private Sub Riga(numero As Integer, conto As Integer, sede As Integer, euro As Decimal, dareRendiconto As Decimal)
-        Azienda.Sql(Ditta.Db, "insert into partitadoppia (NumeroTransazione, IdSede, DataTransazione, DataReport, IdConto, IdGruppo, IdProgetto, IdProgettoRendiconto, IdValuta, IsoValuta, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi, DareRendiconto, AvereRendiconto, Description, IdSedeCompetenza, IdSedeAmm) values (@p0, 1, @p1, @p1, @p2, 52, 10000001, 10000002, 1002, 'KES', @p3, 0, @p3, 0, @p4, 0, @p5, @p6, @p6)",
-                    numero, New Date(2024, 6, 10), conto, euro, dareRendiconto, "Movimento", sede)
+    ''' <summary>A line of the Nairobi project (10000002), booked on the NGO (10000001) unless said,
+    ''' in KES on 10 June 2024.</summary>
+    Private Sub Riga(numero As Integer, conto As Integer, sede As Integer, euro As Decimal, dareRendiconto As Decimal, Optional progetto As Integer = 10000001)
+        Azienda.Sql(Ditta.Db, "insert into partitadoppia (NumeroTransazione, IdSede, DataTransazione, DataReport, IdConto, IdGruppo, IdProgetto, IdProgettoRendiconto, IdValuta, IsoValuta, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi, DareRendiconto, AvereRendiconto, Description, IdSedeCompetenza, IdSedeAmm) values (@p0, 1, @p1, @p1, @p2, 52, @p7, 10000002, 1002, 'KES', @p3, 0, @p3, 0, @p4, 0, @p5, @p6, @p6)",
+                    numero, New Date(2024, 6, 10), conto, euro, dareRendiconto, "Movimento", sede, progetto)
     End Sub
 
     Private Shared Function Tabella(nome As String) As String
@@ -29,6 +31,7 @@ Public Class SvisteIssue74bTests
         Dim f = Apri("ChiusurPerFineEs")
         Controllo(f, "DataInizio").Text = "01/01/2024"
         Controllo(f, "DataFine").Text = "31/12/2024"
+        Scegli(f, "DcProgettoL", 10000002)
         Clic(f, bottone)
         Return f
     End Function
@@ -58,5 +61,21 @@ Public Class SvisteIssue74bTests
         Pagina("Button36")
         Dim righe = Azienda.Sql(Ditta.Db, "select SaldoOneri from " & Tabella("ChiusuraCaONG") & " where IdContoOneri = 7403")
         Assert.Equal({"200"}, righe.Rows.Cast(Of DataRow).Select(Function(r) CDec(r(0)).ToString("0")))
+    End Sub
+
+    ''' <summary>Project report (Button44) of the Nairobi project: a cost of 300 on the project and
+    ''' an equal one on the NGO, both of the project, give the view 600 (its UNION merged the two
+    ''' equal rows, and one cost was lost).</summary>
+    <Fact>
+    Public Sub DueCostiUgualiDelReportDiProgettoRestanoDue()
+        Azienda.Sql(Ditta.Db, "insert into OrdineBilancio (Natura, IDMacroContiCoge, Ordine) select @p0, 4, 2 where not exists (select 1 from OrdineBilancio where IDMacroContiCoge = 4)", "Expenditures")
+        Azienda.Sql(Ditta.Db, "insert into gruppicoge (IDGruppo, IdGruppi, Gruppi, category, IDMacro) values (7404, 'B.74', @p0, 'C', 4)", "Materiali 74")
+        Azienda.Sql(Ditta.Db, "insert into GruppiCogeRiclCee (IDMacroContiCoge, IdCodice) values (4, 'B.74')")
+        Azienda.Sql(Ditta.Db, "insert into conti (IdConto, NomeConto, ContoReport, IdChiave, IdProgetto, IdGruppoCoge, idgruppi, IdMastro, IDTipoConto) values (7404, @p0, 'B.74.1', 'B.74.1', 10000001, 7404, 'B.74', 4, 1)", "Materiali 74")
+        Azienda.Sql(Ditta.Db, "delete from AreaBilProgetti where IdProgetto = 10000002")
+        Riga(7404, 7404, 2, 300, 300, 10000002)
+        Riga(7405, 7404, 2, 300, 300)
+        Pagina("Button44")
+        Assert.Equal(600D, CDec(Azienda.Sql(Ditta.Db, "select sum(Saldo) from EstrazioneBilancioProgetto where IdGruppi = 'B.74'").Rows(0)(0)))
     End Sub
 End Class
