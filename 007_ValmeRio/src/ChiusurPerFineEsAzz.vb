@@ -486,6 +486,7 @@ Partial Friend Class ChiusurPerFineEs
         Dim SelezioneCella As Integer
         If DGADataGrid1 Is Nothing Then Exit Sub
         If IsNothing.IsNt(DGADataGrid1.Rows.Count) Then Exit Sub
+        If e.RowIndex < 0 Then Exit Sub
 
 
         NC = DGADataGrid1.Columns(e.ColumnIndex).Name
