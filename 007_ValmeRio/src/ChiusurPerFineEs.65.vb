@@ -161,8 +161,12 @@ Partial Friend Class ChiusurPerFineEs
 
             ' QuotaOng is derived as whatever remains of 100 after the donor and third-party
             ' shares, e.g. QuotaDonor 60 and QuotaTerzi 15 give QuotaOng 25. A donor share above
-            ' 100 minus QuotaTerzi makes it negative.
-            S_qta = 100 - S_qta - rrcd1("QuotaTerzi").Value
+            ' 100 minus QuotaTerzi makes it negative. An empty QuotaTerzi counts as 0.
+            If IsNt(rrcd1("QuotaTerzi").Value) Then
+                S_qta = 100 - S_qta
+            Else
+                S_qta = 100 - S_qta - rrcd1("QuotaTerzi").Value
+            End If
             rrcd1("QuotaOng").Value = S_qta
             rrcd1.Update()
             rrcd1.Close()
