@@ -37,24 +37,34 @@ Public Class SvisteIssue74cTests
     End Sub
 
     ''' <summary>Evdarex closing page (Button17, for a company named Evdarex): Nairobi's project, with
-    ''' 1000 of costs, a budget area and neither partner nor third-party share set nor any A.1.1 income, gets a donor
-    ''' share of 100 and an economic balance of 1000 (the empty shares made the donor's NULL, and the
-    ''' missing A.1.1 sum the balance's, both stored as 0).</summary>
+    ''' 1000 of costs, a budget area, no partner or third-party share and no A.1.1 income, gets a
+    ''' donor share of 100 and an economic balance of 1000 (the empty shares made the donor's NULL,
+    ''' and the missing A.1.1 sum the balance's, both stored as 0). Its donor share edited to 80 in
+    ''' the grid leaves the partner 20 and the donor's income 800 (100 - 80 - the empty third-party
+    ''' share failed: the partner got 80, and after the edit's mend nothing was recomputed).</summary>
     <Fact>
     Public Sub UnProgettoSenzaQuoteNeRicaviTieneQuotaDonorESaldoEconomico()
         Azienda.Sql(Ditta.Db, "insert into partitadoppia (NumeroTransazione, IdSede, DataTransazione, DataReport, IdConto, IdGruppo, IdProgetto, IdProgettoRendiconto, IdValuta, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi, Description, IdSedeCompetenza, IdSedeAmm) values (7402, 1, @p0, @p0, 110, 31, 10000002, 10000002, 1001, 1000, 0, 1000, 0, @p1, 2, 2)", New Date(2024, 6, 10), "Pompe")
         Azienda.Sql(Ditta.Db, "insert into AreaBilProgetti (Idprogetto, IdAreaBil, CoFin) values (10000002, 1, 0)")
         Dim nome = Azienda.Campo("ApriDbSede", "Nome_Azienda")
         Azienda.Campo("ApriDbSede", "Nome_Azienda") = "EVDAREX"
+        Dim f As Form
         Try
-            Dim f = Apri("ChiusurPerFineEs")
+            f = Apri("ChiusurPerFineEs")
             Controllo(f, "DataInizio").Text = "01/01/2024"
             Controllo(f, "DataFine").Text = "31/12/2024"
             Clic(f, "Button17")
         Finally
             Azienda.Campo("ApriDbSede", "Nome_Azienda") = nome
         End Try
-        Dim riga = Azienda.Sql(Ditta.Db, "select QuotaDonor, SaldoCEconomico from [ChiusuraFE" & Environment.MachineName.Split("."c)(0) & "] where IdProgetto = 10000002").Rows(0)
+        Dim tabella = "[ChiusuraFE" & Environment.MachineName.Split("."c)(0) & "]"
+        Dim riga = Azienda.Sql(Ditta.Db, "select QuotaDonor, SaldoCEconomico from " & tabella & " where IdProgetto = 10000002").Rows(0)
         Assert.Equal("100 1000", CDec(riga(0)).ToString("0") & " " & CDec(riga(1)).ToString("0"))
+        Dim g = CType(Controllo(f, "DataGridChiusuraEvdarex"), DataGridView)
+        g.CurrentCell = g.Rows(0).Cells("QuotaDonor")
+        g.CurrentCell.Value = 80D
+        Assert.Empty(Azienda.ModaliChiuse(Sub() Azienda.Evento(g, "OnCellEndEdit", New DataGridViewCellEventArgs(g.CurrentCell.ColumnIndex, 0))))
+        riga = Azienda.Sql(Ditta.Db, "select P.QuotaOng, C.ProventiDonor from progetti P, " & tabella & " C where P.ID = 10000002 and C.IdProgetto = 10000002").Rows(0)
+        Assert.Equal("20 800", CDec(riga(0)).ToString("0") & " " & CDec(riga(1)).ToString("0"))
     End Sub
 End Class
