@@ -37,15 +37,15 @@ Public Class SvisteIssue74cTests
     End Sub
 
     ''' <summary>Evdarex closing page (Button17, for a company named Evdarex): Nairobi's project, with
-    ''' 1000 of costs, a budget area, no partner or third-party share and no A.1.1 income, gets a
+    ''' 1000 of costs, no budget area, no partner or third-party share and no A.1.1 income, gets a
     ''' donor share of 100 and an economic balance of 1000 (the empty shares made the donor's NULL,
-    ''' and the missing A.1.1 sum the balance's, both stored as 0). Its donor share edited to 80 in
+    ''' and the missing A.1.1 sum the balance's, both stored as 0; without a budget area its row
+    ''' broke the NOT NULL Cofin and no project was listed). Its donor share edited to 80 in
     ''' the grid leaves the partner 20 and the donor's income 800 (100 - 80 - the empty third-party
     ''' share failed: the partner got 80, and after the edit's mend nothing was recomputed).</summary>
     <Fact>
     Public Sub UnProgettoSenzaQuoteNeRicaviTieneQuotaDonorESaldoEconomico()
         Azienda.Sql(Ditta.Db, "insert into partitadoppia (NumeroTransazione, IdSede, DataTransazione, DataReport, IdConto, IdGruppo, IdProgetto, IdProgettoRendiconto, IdValuta, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi, Description, IdSedeCompetenza, IdSedeAmm) values (7402, 1, @p0, @p0, 110, 31, 10000002, 10000002, 1001, 1000, 0, 1000, 0, @p1, 2, 2)", New Date(2024, 6, 10), "Pompe")
-        Azienda.Sql(Ditta.Db, "insert into AreaBilProgetti (Idprogetto, IdAreaBil, CoFin) values (10000002, 1, 0)")
         Dim nome = Azienda.Campo("ApriDbSede", "Nome_Azienda")
         Azienda.Campo("ApriDbSede", "Nome_Azienda") = "EVDAREX"
         Dim f As Form
