@@ -106,9 +106,9 @@ Partial Friend Class ChiusuraBilancio
                 ' The closing entry reverses the balance on the account itself. Euro = 150 posts
                 ' europrelievi 150 here, and eurodepositi 150 on the IDC_Partita row below. Euro =
                 ' -80 posts eurodepositi 80 here and europrelievi 80 on the counterpart. The
-                ' importo columns follow the sign of Euro, not their own. When Euro is 0, no
-                ' amount column is set.
-                If (rrcd0.Fields("Euro").Value > 0) Then
+                ' importo columns follow the sign of Euro, not their own. When Euro is 0, they
+                ' follow the sign of importo.
+                If (rrcd0.Fields("Euro").Value > 0 OrElse (rrcd0.Fields("Euro").Value = 0 AndAlso rrcd0.Fields("importo").Value > 0)) Then
                     rrcd4.Fields("importodepositi").Value = 0
                     rrcd4.Fields("importoprelievi").Value = rrcd0.Fields("importo").Value
                     rrcd4.Fields("eurodepositi").Value = 0
@@ -120,7 +120,7 @@ Partial Friend Class ChiusuraBilancio
                     rrcd4.Fields("AValuta").Value = rrcd0.Fields("DValuta").Value
                 End If
 
-                If (rrcd0.Fields("Euro").Value < 0) Then
+                If (rrcd0.Fields("Euro").Value < 0 OrElse (rrcd0.Fields("Euro").Value = 0 AndAlso rrcd0.Fields("importo").Value < 0)) Then
                     rrcd4.Fields("importodepositi").Value = (rrcd0.Fields("importo").Value * -1)
                     rrcd4.Fields("importoprelievi").Value = 0
                     rrcd4.Fields("eurodepositi").Value = (rrcd0.Fields("Euro").Value * -1)
@@ -177,7 +177,7 @@ Partial Friend Class ChiusuraBilancio
                 rrcd4.Fields("Correzione").Value = True
                 rrcd4.Fields("Spunta").Value = True
                 rrcd4.Fields("Definito").Value = True
-                If (rrcd0.Fields("Euro").Value > 0) Then
+                If (rrcd0.Fields("Euro").Value > 0 OrElse (rrcd0.Fields("Euro").Value = 0 AndAlso rrcd0.Fields("importo").Value > 0)) Then
                     rrcd4.Fields("importodepositi").Value = rrcd0.Fields("importo").Value
                     rrcd4.Fields("importoprelievi").Value = 0
                     rrcd4.Fields("eurodepositi").Value = rrcd0.Fields("Euro").Value
@@ -189,7 +189,7 @@ Partial Friend Class ChiusuraBilancio
                     rrcd4.Fields("AValuta").Value = 0
                 End If
 
-                If (rrcd0.Fields("Euro").Value < 0) Then
+                If (rrcd0.Fields("Euro").Value < 0 OrElse (rrcd0.Fields("Euro").Value = 0 AndAlso rrcd0.Fields("importo").Value < 0)) Then
                     rrcd4.Fields("importodepositi").Value = 0
                     rrcd4.Fields("importoprelievi").Value = (rrcd0.Fields("importo").Value * -1)
                     rrcd4.Fields("eurodepositi").Value = 0
@@ -293,7 +293,7 @@ Partial Friend Class ChiusuraBilancio
                 ' The opening entry gives the account the same side as its balance. Euro = 150
                 ' posts eurodepositi 150 here and europrelievi 150 on the IDC_Partita_Apertura
                 ' row. This restores what the closing entry took off.
-                If (rrcd0.Fields("Euro").Value > 0) Then
+                If (rrcd0.Fields("Euro").Value > 0 OrElse (rrcd0.Fields("Euro").Value = 0 AndAlso rrcd0.Fields("importo").Value > 0)) Then
                     rrcd4.Fields("importodepositi").Value = rrcd0.Fields("importo").Value
                     rrcd4.Fields("importoprelievi").Value = 0
                     rrcd4.Fields("eurodepositi").Value = rrcd0.Fields("Euro").Value
@@ -305,7 +305,7 @@ Partial Friend Class ChiusuraBilancio
                     rrcd4.Fields("AValuta").Value = 0
                 End If
 
-                If (rrcd0.Fields("Euro").Value < 0) Then
+                If (rrcd0.Fields("Euro").Value < 0 OrElse (rrcd0.Fields("Euro").Value = 0 AndAlso rrcd0.Fields("importo").Value < 0)) Then
                     rrcd4.Fields("importodepositi").Value = 0
                     rrcd4.Fields("importoprelievi").Value = (rrcd0.Fields("importo").Value * -1)
                     rrcd4.Fields("eurodepositi").Value = 0
@@ -358,13 +358,13 @@ Partial Friend Class ChiusuraBilancio
                 rrcd4.Fields("Correzione").Value = True
                 rrcd4.Fields("Spunta").Value = True
                 rrcd4.Fields("Definito").Value = True
-                If (rrcd0.Fields("Euro").Value > 0) Then
+                If (rrcd0.Fields("Euro").Value > 0 OrElse (rrcd0.Fields("Euro").Value = 0 AndAlso rrcd0.Fields("importo").Value > 0)) Then
                     rrcd4.Fields("importodepositi").Value = 0
                     rrcd4.Fields("importoprelievi").Value = rrcd0.Fields("importo").Value
                     rrcd4.Fields("eurodepositi").Value = 0
                     rrcd4.Fields("europrelievi").Value = rrcd0.Fields("Euro").Value
                 End If
-                If (rrcd0.Fields("Euro").Value < 0) Then
+                If (rrcd0.Fields("Euro").Value < 0 OrElse (rrcd0.Fields("Euro").Value = 0 AndAlso rrcd0.Fields("importo").Value < 0)) Then
                     rrcd4.Fields("importodepositi").Value = (rrcd0.Fields("importo").Value * -1)
                     rrcd4.Fields("importoprelievi").Value = 0
                     rrcd4.Fields("eurodepositi").Value = (rrcd0.Fields("Euro").Value * -1)
