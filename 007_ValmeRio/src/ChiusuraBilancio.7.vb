@@ -71,7 +71,7 @@ Partial Friend Class ChiusuraBilancio
         Do While Not rrcd0.EOF
             ' Rows whose importo and Euro are both missing or zero produce no entries, but they
             ' still advance the progress bar.
-            If (Not IsNumeric(rrcd0.Fields("importo").Value) Or rrcd0.Fields("importo").Value = 0) And (Not IsNumeric(rrcd0.Fields("Euro").Value) Or rrcd0.Fields("Euro").Value = 0) Then
+            If (Not IsNumeric(rrcd0.Fields("importo").Value) OrElse rrcd0.Fields("importo").Value = 0) And (Not IsNumeric(rrcd0.Fields("Euro").Value) OrElse rrcd0.Fields("Euro").Value = 0) Then
                 GoTo Prossimo
             End If
             AggiornaProgressivoPrimaNotaserie(Maxserie)
