@@ -246,6 +246,7 @@ Partial Module ChiusurPerFineEsModuliReg
             r3("AValuta").Value = 0
             r3("Darerendiconto").Value = 0
             r3("AvereRendiconto").Value = 0
+            r3("importoprelievi").Value = 0
 
             ' On this project the debit account takes the deposit columns and the credit account
             ' takes the withdrawal columns, the reverse of the first pair.
