@@ -328,7 +328,7 @@ PROSEGUI1:
             Exit Sub
         End If
         If F_UsaUic() And Not IsNt(C_Sede) Then
-            TreatForms.LoadForm("CambiApplicaInforEuroSedi", True)
+            TreatForms.LoadForm("CambiApplicaUicSedi", True)
             CambiApplicaUicSedi.Datainizio.Text = DataInizio.Text
             CambiApplicaUicSedi.Datafine.Text = DataFine.Text
             Me.Hide()
@@ -440,6 +440,7 @@ PROSEGUI:
 
         If DataGridRisc Is Nothing Then Exit Sub
         If IsNt(DataGridRisc.Rows.Count) Then Exit Sub
+        If e.RowIndex < 0 Then Exit Sub
 
 
         Dim num1 As Integer
@@ -587,6 +588,8 @@ PROSEGUI1:
 PROSEGUI3:
 
         RidimensionaRR()
+
+        CalcolaTotaliRR()
 
         ' The reload may move the current row, so the positions are read again.
         PosStart1RR = DataGridRisc.FirstDisplayedScrollingRowIndex

@@ -109,9 +109,9 @@ Partial Class ChiusurPerFineEs
         ' C_Progetto is concatenated as a number, so the HAVING compares it numerically.
         cmd += vbCrLf & " HAVING ((( P.idprogettorendiconto)=" & C_Progetto & "))"
 
-        ' UNION, not UNION ALL, so any two rows that match in every column, Saldo included,
-        ' collapse into one row of the view.
-        cmd += vbCrLf & " UNION " ' inizio progetto 1 avanzi
+        ' UNION ALL, not UNION, so two rows that match in every column, Saldo included, both
+        ' stay in the view.
+        cmd += vbCrLf & " UNION ALL " ' inizio progetto 1 avanzi
         cmd += vbCrLf & " SELECT "
         cmd += vbCrLf & "P.IsoValuta , "
         cmd += vbCrLf & "'" & DataIni & "' as Inizio , "
@@ -194,7 +194,7 @@ Partial Class ChiusurPerFineEs
         cmd += vbCrLf & ", GruppiCogeRiclCee.conto"
         cmd += vbCrLf & " HAVING ((( P.idprogettorendiconto)=" & C_Progetto & "))"
 
-        cmd += vbCrLf & " UNION"
+        cmd += vbCrLf & " UNION ALL"
         cmd += vbCrLf & " SELECT "
 
         cmd += vbCrLf & "P.IsoValuta , "
@@ -296,11 +296,16 @@ Partial Class ChiusurPerFineEs
         ' This closes the parenthesis opened after "as".
         cmd += vbCrLf & " )"
 
-        ' From here any error resumes at the following line, so RefreshLinks runs whether or not
-        ' the CREATE VIEW succeeded.
-        On Error GoTo lblerr
+        ' A failed CREATE VIEW is reported and ends the routine. After it any error resumes at
+        ' the following line.
+        Err.Clear()
 
         cn.Execute(cmd)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Sub
+        End If
+        On Error GoTo lblerr
 
         RefreshLinks()
         Exit Sub
@@ -529,15 +534,26 @@ lblerr:
 
             ' This opens a single-column recordset for the edited row, keyed by IdTransazione,
             ' with ADODB keyset cursor (1) and pessimistic lock (2). If no row matches, Fields(0)
-            ' fails and lblerr resumes past it.
+            ' fails and the edit is reverted.
             sql = "Select  " & MFieldName & " from " & NomeTabellaUFC
             sql += vbCrLf & " where  IdTransazione=" & N_RigaGDC
 
+            On Error Resume Next
+            Err.Clear()
             .Open(sql, cn, 1, 2)
 
             .Fields(0).Value = valore
             .Update()
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description)
+                .CancelUpdate()
+                If .State <> 0 Then .Close()
+                DataGridDiffC.Rows(PosDgvDCPO1).Cells(MFieldName).Value = SalvaValore
+                SalvaValore = ""
+                Exit Sub
+            End If
             .Close()
+            On Error GoTo lblerr
 
         End With
         ' The grid is resized and totals recomputed only after a saved SaldoGiroconto value.

@@ -12,6 +12,7 @@ Partial Friend Class ChiusurPerFineEs
 
         If DataGridChiusuraEvdarex Is Nothing Then Exit Sub
         If IsNt(DataGridChiusuraEvdarex.Rows.Count) Then Exit Sub
+        If e.RowIndex < 0 Then Exit Sub
 
         Dim NomeColonna As String
         Dim Conto As Integer
@@ -111,9 +112,9 @@ Partial Friend Class ChiusurPerFineEs
         End If
 
         If IsNumeric(Valore) Then
-            ' Dots become commas before CDec, so a value typed with a dot parses where the comma
-            ' is the decimal separator.
-            Valore = Replace(Valore, ".", ",")
+            ' Dots become the current culture's decimal separator before CDec, so a value typed
+            ' with a dot parses where the comma is the decimal separator.
+            Valore = Replace(Valore, ".", System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator)
 
             Valore = CDec(Valore)
         End If
@@ -160,8 +161,12 @@ Partial Friend Class ChiusurPerFineEs
 
             ' QuotaOng is derived as whatever remains of 100 after the donor and third-party
             ' shares, e.g. QuotaDonor 60 and QuotaTerzi 15 give QuotaOng 25. A donor share above
-            ' 100 minus QuotaTerzi makes it negative.
-            S_qta = 100 - S_qta - rrcd1("QuotaTerzi").Value
+            ' 100 minus QuotaTerzi makes it negative. An empty QuotaTerzi counts as 0.
+            If IsNt(rrcd1("QuotaTerzi").Value) Then
+                S_qta = 100 - S_qta
+            Else
+                S_qta = 100 - S_qta - rrcd1("QuotaTerzi").Value
+            End If
             rrcd1("QuotaOng").Value = S_qta
             rrcd1.Update()
             rrcd1.Close()
@@ -210,9 +215,11 @@ Partial Friend Class ChiusurPerFineEs
         PosDgvEvdarex = DataGridChiusuraEvdarex.CurrentRow.Index
 
         Exit Sub
-' Any failure during the save is skipped and execution carries on with the next statement.
+' Any failure during the save is shown and the statement is saved, then the edit stops.
 errore:
-        Resume Next
+        MsgBox(Err.Description)
+        Call SalvaInTxtComando(sql)
+        Exit Sub
 
     End Sub
     Private Sub DataGridChiusuraEvdarex_CellEnter(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridChiusuraEvdarex.CellEnter

@@ -309,7 +309,7 @@ Partial Friend Class ChiusuraPAtrimonialiACurr
         If IsNt(C_Progetto) Then Exit Sub
         If DataGrid1 Is Nothing Then Exit Sub
         If IsNt(DataGrid1.Rows.Count) Then Exit Sub
-        If IsNt(PosDgv1) Then Exit Sub
+        If e.RowIndex < 0 Then Exit Sub
         Dim ColName As String = DataGrid1.Columns(e.ColumnIndex).Name
 
         Select Case LCase(ColName)
@@ -618,7 +618,7 @@ Partial Friend Class ChiusuraPAtrimonialiACurr
         If IsNt(C_Progetto) Then DcProgettoL.Focus() : Exit Sub
         If IsNt(C_Progetto) Then DcProgettoL.Focus() : Exit Sub
 
-        If IsNt(DataReg) Then DataReg.Text = DateSerial(Year(F_DataEsercizio()), 12, 31)
+        If IsNt(DataReg.Text) Then DataReg.Text = DateSerial(Year(F_DataEsercizio()), 12, 31)
         DataReg.Select(0, Len(DataReg.Text))
 
     End Sub
@@ -633,6 +633,7 @@ Partial Friend Class ChiusuraPAtrimonialiACurr
                 If Not valida Then
                     DataReg.Select(0, Len(DataReg.Text))
                     DataReg.Focus()
+                    GoTo L0
                 Else
 
                     DataReg.Text = Val_Data
@@ -815,7 +816,7 @@ L0:
         If IsNt(C_ValutaDest) Then Errore = True : MsgBox(S_SelCurr) : Exit Sub
         If IsNt(Descrizione.Text) Then Descrizione.Focus() : Exit Sub
         If IsNt(DataReg.Text) Then DataReg.Focus() : Errore = True : MsgBox(S_SelProj) : Exit Sub
-        If IsNt(DataReg.Text) Then DataReg.Focus() : Errore = True : MsgBox(S_SelProj) : Exit Sub
+        If Not IsDate(DataReg.Text) Then Errore = True : MsgBox(S_WrongDate) : DataReg.Focus() : Exit Sub
         If IsNt(Data.Text) Or Not IsDate(Data.Text) Then Errore = True : MsgBox(S_WrongDate) : Data.Focus() : Exit Sub
         If Not ControllaDate(CDate(DataReg.Text), CDate(DataReg.Text), C_Progetto, 0) Then Errore = True : Data.Focus() : Exit Sub
         If IsNt(C_Sede) And C_Progetto = 10000001 Then DCSede.Focus() : Exit Sub
@@ -1265,13 +1266,12 @@ L0:
         sql &= vbCrLf & " From valute V"
         sql &= vbCrLf & " INNER JOIN Partitadoppia P on P.idValuta = V.id"
         sql &= vbCrLf & " Where "
-        sql &= vbCrLf & " ( P.idProgettorendiconto = " & C_Progetto
+        sql &= vbCrLf & " (( P.idProgettorendiconto = " & C_Progetto
         If Not IsNt(C_Sede) Then sql &= vbCrLf & " AND P.idSedeamm =" & C_Sede
 
-        ' AND binds tighter than OR, so currency 1001 is always listed unless it is the origin
-        ' currency. Project currencies are listed even when one equals the origin. GROUP BY
-        ' removes the repeats produced by the join.
-        sql &= vbCrLf & ") OR  V.id = 1001 "
+        ' Currency 1001 is always listed, and the origin currency never is. GROUP BY removes the
+        ' repeats produced by the join.
+        sql &= vbCrLf & ") OR  V.id = 1001) "
         sql &= vbCrLf & " And not V.id = " & C_ValutaOr
         sql &= vbCrLf & " GROUP BY "
         sql &= vbCrLf & " V.id "

@@ -30,7 +30,7 @@ Partial Friend Class ChiusuraPAtrimonialiaOng
             Exit Sub
         End If
 
-        If IsNt(DataReg.Text) Then
+        If IsNt(DataReg.Text) Or Not IsDate(DataReg.Text) Then
             DataReg.Focus()
             Errore = True
             MsgBox(S_SelProj())
@@ -102,7 +102,7 @@ Partial Friend Class ChiusuraPAtrimonialiaOng
 
             Exit Sub
         End If
-        If IsNt(DataReg.Text) Then
+        If IsNt(DataReg.Text) Or Not IsDate(DataReg.Text) Then
             DataReg.Focus()
             Errore = True
             MsgBox(S_SelProj())
@@ -155,10 +155,13 @@ Partial Friend Class ChiusuraPAtrimonialiaOng
             rrcd0.MoveFirst()
         End If
 
+        Inizio = 0
+        Fine = 0
+
         While rrcd0.EOF = False
-            ' From here to the end of the procedure a runtime error skips the failing statement
-            ' and the loop carries on, so one row that fails does not stop the run.
-            On Error Resume Next
+            ' From here to the end of the procedure a runtime error stops the run and is shown,
+            ' and the series update and reload are not done.
+            On Error GoTo ErroreCPO8
 
             ' Each balance is withdrawals minus deposits: 500 withdrawn and 200 deposited give
             ' 300. The same sign rule holds for the euro and currency amounts.
@@ -179,7 +182,7 @@ Partial Friend Class ChiusuraPAtrimonialiaOng
             Tbloutput1 = "select * from partitadoppia where idtransazione =0"
 
 
-            rrcd4.Open(Tbloutput1, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+            If rrcd4.State = ObjectStateEnum.adStateClosed Then rrcd4.Open(Tbloutput1, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
             If Not IsNt(Euro) Then
                 Estingui(SedeEse, SedeEse, importo, Euro, DValuta, DataFine.Text, DataReg.Text, DescrizioneCPO.Text, Me.Name, nr_recordCPO, Check2CPO.CheckState, Inizio, Fine)
@@ -206,6 +209,11 @@ Partial Friend Class ChiusuraPAtrimonialiaOng
         ' Reloads the closure list so it reflects the postings just made.
         CaricaChiusureCPONEW()
 
+        Exit Sub
+ErroreCPO8:
+        MsgBox(Err.Description)
+        Close_rrcd()
+        ProgressBar1.Visible = False
     End Sub
 
     Private Sub ButCPO9_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ButCPO9.Click
@@ -263,7 +271,7 @@ Partial Friend Class ChiusuraPAtrimonialiaOng
             DescrizioneCPO.Focus()
             Exit Sub
         End If
-        If IsNt(DataReg.Text) Then
+        If IsNt(DataReg.Text) Or Not IsDate(DataReg.Text) Then
             DataReg.Focus()
             Errore = True
             MsgBox(S_SelProj())
@@ -316,8 +324,11 @@ Partial Friend Class ChiusuraPAtrimonialiaOng
             rrcd0.MoveFirst()
         End If
 
+        Inizio = 0
+        Fine = 0
+
         While rrcd0.EOF = False
-            On Error Resume Next
+            On Error GoTo ErroreCPO10
 
             importo = rrcd0("importoprelievi").Value - rrcd0("importodepositi").Value
             Euro = rrcd0("europrelievi").Value - rrcd0("eurodepositi").Value
@@ -333,7 +344,7 @@ Partial Friend Class ChiusuraPAtrimonialiaOng
                 ' Estingui. ButCPO8 passes the competence site in both places.
                 IdValuta = rrcd0("IdSedeAmm").Value
                 Tbloutput1 = "select * from partitadoppia where idtransazione =0"
-                rrcd4.Open(Tbloutput1, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+                If rrcd4.State = ObjectStateEnum.adStateClosed Then rrcd4.Open(Tbloutput1, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
                 If Not IsNt(Euro) Then
 
                     Estingui(SedeEse, IdValuta, importo, Euro, DValuta, DataFine.Text, DataReg.Text, DescrizioneCPO.Text, Me.Name, nr_recordCPO, Check2CPO.CheckState, Inizio, Fine)
@@ -362,6 +373,11 @@ Partial Friend Class ChiusuraPAtrimonialiaOng
         ProgressBar1.Visible = False
         CaricaChiusureCPONEW()
 
+        Exit Sub
+ErroreCPO10:
+        MsgBox(Err.Description)
+        Close_rrcd()
+        ProgressBar1.Visible = False
     End Sub
 
 
@@ -380,7 +396,7 @@ Partial Friend Class ChiusuraPAtrimonialiaOng
             DescrizioneCPO.Focus()
             Exit Sub
         End If
-        If IsNt(DataReg.Text) Then
+        If IsNt(DataReg.Text) Or Not IsDate(DataReg.Text) Then
             DataReg.Focus()
             Errore = True
             MsgBox(S_SelProj())
@@ -432,8 +448,11 @@ Partial Friend Class ChiusuraPAtrimonialiaOng
         Tbloutput1 = "select * from partitadoppia where idtransazione =0"
         rrcd4.Open(Tbloutput1, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
+        Inizio = 0
+        Fine = 0
+
         While rrcd0.EOF = False
-            On Error Resume Next
+            On Error GoTo ErroreCPO11
 
             importo = rrcd0("importoprelievi").Value - rrcd0("importodepositi").Value
             Euro = rrcd0("europrelievi").Value - rrcd0("eurodepositi").Value
@@ -446,7 +465,7 @@ Partial Friend Class ChiusuraPAtrimonialiaOng
                 If Not (rrcd0("IdSedeCompetenza").Value = rrcd0("IdSedeAmm").Value) Or Not (rrcd0("IdValuta").Value = 1001) Then
                     sedeEse = rrcd0("IdSedeCompetenza").Value
                     Tbloutput1 = "select * from partitadoppia where idtransazione =0"
-                    rrcd4.Open(Tbloutput1, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+                    If rrcd4.State = ObjectStateEnum.adStateClosed Then rrcd4.Open(Tbloutput1, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
                     ChiudiAEuro(sedeEse, sedeEse, 1001, importo, Euro, DValuta, DataFine.Text, DataReg.Text, DescrizioneCPO.Text, Me.Name, nr_recordCPO, Check2CPO.CheckState, Inizio, Fine)
 
                     Nr_RecordTCPO.Text = nr_recordCPO
@@ -471,6 +490,12 @@ Partial Friend Class ChiusuraPAtrimonialiaOng
         ProgressBar1.Visible = False
 
         CaricaChiusureCPONEW()
+
+        Exit Sub
+ErroreCPO11:
+        MsgBox(Err.Description)
+        Close_rrcd()
+        ProgressBar1.Visible = False
     End Sub
 
 

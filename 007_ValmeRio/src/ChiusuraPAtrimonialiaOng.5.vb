@@ -29,7 +29,7 @@ Partial Friend Class ChiusuraPAtrimonialiaOng
 
             Exit Sub
         End If
-        If IsNt(DataReg.Text) Then
+        If IsNt(DataReg.Text) Or Not IsDate(DataReg.Text) Then
             DataReg.Focus()
             Errore = True
             MsgBox(S_SelProj)
@@ -69,6 +69,9 @@ Partial Friend Class ChiusuraPAtrimonialiaOng
             PassiBarra = ProgressBar1.Maximum / rrcd0.RecordCount
             rrcd0.MoveFirst()
         End If
+        Inizio = 0
+        Fine = 0
+
         Do While Not rrcd0.EOF
 
             On Error Resume Next
@@ -173,7 +176,7 @@ Partial Friend Class ChiusuraPAtrimonialiaOng
                     Valore = DataGridCPO.Rows(PosDgvCPO1).Cells("Importodepositi").Value
                     Dim Descrizione As String
                     Descrizione = DataGridCPO.Rows(PosDgvCPO1).Cells("descrizione").Value
-                    If Not IsNt(Valore) And Not valore like "euro" Then
+                    If Not IsNt(Valore) And Not LCase(Descrizione) Like "euro" Then
                         TextBox1CPO.Text = CambioUIC(Descrizione, Valore, DataFine.Text)
                     End If
                 Case "europrelievi"
@@ -181,7 +184,7 @@ Partial Friend Class ChiusuraPAtrimonialiaOng
                     Valore = DataGridCPO.Rows(PosDgvCPO1).Cells("importoprelievi").Value
                     Dim Descrizione As String
                     Descrizione = DataGridCPO.Rows(PosDgvCPO1).Cells("descrizione").Value
-                    If Not IsNt(Valore) And Not valore like "euro" Then
+                    If Not IsNt(Valore) And Not LCase(Descrizione) Like "euro" Then
                         TextBox1CPO.Text = CambioUIC(Descrizione, Valore, DataFine.Text)
                     End If
             End Select
@@ -195,7 +198,7 @@ Partial Friend Class ChiusuraPAtrimonialiaOng
                     Valore = DataGridCPO.Rows(PosDgvCPO1).Cells("Importodepositi").Value
                     Dim Descrizione As String
                     Descrizione = DataGridCPO.Rows(PosDgvCPO1).Cells("descrizione").Value
-                    If Not IsNt(Valore) And Not valore like "euro" Then
+                    If Not IsNt(Valore) And Not LCase(Descrizione) Like "euro" Then
                         TextBox1CPO.Text = Cambio(Descrizione, Valore, DataFine.Text)
                     End If
                 Case "europrelievi"
@@ -203,7 +206,7 @@ Partial Friend Class ChiusuraPAtrimonialiaOng
                     Dim Descrizione As String
                     Valore = DataGridCPO.Rows(PosDgvCPO1).Cells("importoprelievi").Value
                     Descrizione = DataGridCPO.Rows(PosDgvCPO1).Cells("descrizione").Value
-                    If Not IsNt(Valore) And Not valore like "euro" Then
+                    If Not IsNt(Valore) And Not LCase(Descrizione) Like "euro" Then
                         TextBox1CPO.Text = Cambio(Descrizione, Valore, DataFine.Text)
                     End If
             End Select

@@ -37,16 +37,22 @@ Partial Friend Class ChiusuraPatrimoniali
 
         rrcdVerifica = rrcd3
         If IsNt(StringaExportDataGrid1) Then Exit Sub
+        If IsNt(DataReg.Text) Or IsDate(DataReg.Text) = False Then
+            Errore = True
+            MsgBox(S_WrongDate)
+            DataReg.Focus()
+            Exit Sub
+        End If
         rrcdVerifica.Open(StringaExportDataGrid1, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
         ' Any checked row that fails the date check stops the whole run before anything is posted.
-        ' C_ProgettoTemp only names that row's project in the message.
+        ' Each ticked row is checked against its own project, C_ProgettoTemp, which the message names.
         Do Until rrcdVerifica.EOF = True
 
             C_ProgettoTemp = rrcdVerifica.Fields("idprogettorendiconto").Value
 
             ' Spunta = -1 marks a checked row; unchecked rows are never date-checked.
-            If rrcdVerifica.Fields("Spunta").Value = -1 And ControllaDate(CDate(DataReg.Text), CDate(DataReg.Text), Id_Progetto, 0) = False Then
+            If rrcdVerifica.Fields("Spunta").Value = -1 And ControllaDate(CDate(DataReg.Text), CDate(DataReg.Text), C_ProgettoTemp, 0) = False Then
 
 
                 MsgBox(S_WrongDate & " " & CaricaValore("Progetti", "titolobreve", "id", C_ProgettoTemp))
@@ -79,7 +85,7 @@ Partial Friend Class ChiusuraPatrimoniali
         ElseIf IsNt(DataReg.Text) Or IsDate(DataReg.Text) = False Then
             Errore = True
             MsgBox(S_WrongDate)
-            Data.Focus()
+            DataReg.Focus()
             Exit Sub
         End If
 
@@ -211,11 +217,17 @@ Partial Friend Class ChiusuraPatrimoniali
         'Controllo se le date ricadono all'interno dell'esercizio inserito.
 
         rrcdVerifica = rrcd3
+        If IsNt(DataReg.Text) Or IsDate(DataReg.Text) = False Then
+            Errore = True
+            MsgBox(S_WrongDate)
+            DataReg.Focus()
+            Exit Sub
+        End If
         rrcdVerifica.Open(StringaExportDataGrid1, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
         Do Until rrcdVerifica.EOF = True
             C_ProgettoTemp = rrcdVerifica.Fields("idprogettorendiconto").Value
-            If rrcdVerifica.Fields("Spunta").Value = -1 And ControllaDate(CDate(DataReg.Text), CDate(DataReg.Text), Id_Progetto, 0) = False Then
+            If rrcdVerifica.Fields("Spunta").Value = -1 And ControllaDate(CDate(DataReg.Text), CDate(DataReg.Text), C_ProgettoTemp, 0) = False Then
                 MsgBox(S_WrongDate & " " & CaricaValore("Progetti", "titolobreve", "id", C_ProgettoTemp))
                 DataReg.Focus()
                 rrcdVerifica.Close()
@@ -242,7 +254,7 @@ Partial Friend Class ChiusuraPatrimoniali
         ElseIf IsNt(DataReg.Text) Or IsDate(DataReg.Text) = False Then
             Errore = True
             MsgBox(S_WrongDate)
-            Data.Focus()
+            DataReg.Focus()
             Exit Sub
 
         End If
@@ -257,7 +269,7 @@ Partial Friend Class ChiusuraPatrimoniali
         ElseIf IsNt(DataReg.Text) Or IsDate(DataReg.Text) = False Then
             Errore = True
             MsgBox(S_WrongDate)
-            Data.Focus()
+            DataReg.Focus()
             Exit Sub
         End If
 
@@ -305,6 +317,9 @@ Partial Friend Class ChiusuraPatrimoniali
             Tbloutput1 = "select * from partitadoppia where idtransazione =0"
             rrcd4.Open(Tbloutput1, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         End If
+
+        Inizio = 0
+        Fine = 0
 
         Do Until rrcd0.EOF = True
 
@@ -363,11 +378,17 @@ Partial Friend Class ChiusuraPatrimoniali
         'Controllo se le date ricadono all'interno dell'esercizio inserito.
 
         rrcdVerifica = rrcd3
+        If IsNt(DataReg.Text) Or IsDate(DataReg.Text) = False Then
+            Errore = True
+            MsgBox(S_WrongDate)
+            DataReg.Focus()
+            Exit Sub
+        End If
         rrcdVerifica.Open(StringaExportDataGrid1, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
         Do Until rrcdVerifica.EOF = True
             C_ProgettoTemp = rrcdVerifica.Fields("idprogettorendiconto").Value
-            If rrcdVerifica.Fields("Spunta").Value = -1 And ControllaDate(CDate(DataReg.Text), CDate(DataReg.Text), Id_Progetto, 0) = False Then
+            If rrcdVerifica.Fields("Spunta").Value = -1 And ControllaDate(CDate(DataReg.Text), CDate(DataReg.Text), C_ProgettoTemp, 0) = False Then
                 MsgBox(S_WrongDate & " " & CaricaValore("Progetti", "titolobreve", "id", C_ProgettoTemp))
                 DataReg.Focus()
                 rrcdVerifica.Close()
@@ -395,7 +416,7 @@ Partial Friend Class ChiusuraPatrimoniali
         ElseIf IsNt(DataReg.Text) Or IsDate(DataReg.Text) = False Then
             Errore = True
             MsgBox(S_WrongDate)
-            Data.Focus()
+            DataReg.Focus()
             Exit Sub
         End If
 

@@ -147,7 +147,7 @@ Partial Friend Class ChiusuraPatrimoniali
         Fine = 0
         If IsNt(Descrizione.Text) Then Errore = True : Descrizione.Focus() : Exit Sub
         If IsNt(Data.Text) Or IsDate(Data.Text) = False Then Errore = True : MsgBox(S_WrongDate) : Data.Focus() : Exit Sub
-        If IsNt(DataReg.Text) Or IsDate(DataReg.Text) = False Then Errore = True : MsgBox(S_WrongDate) : Data.Focus() : Exit Sub
+        If IsNt(DataReg.Text) Or IsDate(DataReg.Text) = False Then Errore = True : MsgBox(S_WrongDate) : DataReg.Focus() : Exit Sub
 
         On Error Resume Next
         If Not DateAperte() Then Exit Sub
@@ -212,7 +212,7 @@ Partial Friend Class ChiusuraPatrimoniali
             .Open(StringaExportDataGrid1, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
             Do While .EOF = False
                 C_ProgettoTemp = .Fields("idprogettorendiconto").Value
-                If .Fields("Spunta").Value = -1 And ControllaDate(CDate(DataReg.Text), CDate(DataReg.Text), Id_Progetto, 0) = False Then
+                If .Fields("Spunta").Value = -1 And ControllaDate(CDate(DataReg.Text), CDate(DataReg.Text), C_ProgettoTemp, 0) = False Then
                     MsgBox(S_WrongDate & " " & CaricaValore("Progetti", "titolobreve", "id", C_ProgettoTemp))
                     DataReg.Focus() : .Close() : Return False
                 End If
