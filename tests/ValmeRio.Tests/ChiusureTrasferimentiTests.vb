@@ -117,6 +117,19 @@ Public MustInherit Class Contabilita
     End Function
 
     ''' <summary>The lines of a transaction as "account:euro in-euro out", by account.</summary>
+    ''' <summary>The transit accounts that the closings need to open: row 16 of TabellaContiUtili
+    ''' (7450) and row 10 of TabellaContiUtiliTransfersHq (7460).</summary>
+    Protected Sub ContiTransitori()
+        If Azienda.Sql(Ditta.Db, "select IdConto from conti where IdConto = 7460").Rows.Count > 0 Then Return
+        For Each conto In {New Object() {7450, "Transitorio patrimoniale", "Z.7450", 2}, New Object() {7460, "Transitorio economico", "Z.7460", 1}}
+            Azienda.Sql(Ditta.Db, "insert into conti (IdConto, NomeConto, ContoReport, IdChiave, IdProgetto, IdGruppoCoge, idgruppi, IdMastro, IDTipoConto) values (@p0, @p1, @p2, @p2, 10000001, 52, 'D.07', @p3, 1)", conto(0), conto(1), conto(2), conto(3))
+        Next
+        Azienda.Sql(Ditta.Db, "delete from TabellaContiUtili where id = 16")
+        Azienda.Sql(Ditta.Db, "insert into TabellaContiUtili (id, IDConto, Description) values (16, 7450, @p0)", "Transitorio")
+        Azienda.Sql(Ditta.Db, "delete from TabellaContiUtiliTransfersHq where id = 10")
+        Azienda.Sql(Ditta.Db, "insert into TabellaContiUtiliTransfersHq (id, IDConto, Description) values (10, 7460, @p0)", "Transitorio")
+    End Sub
+
     Protected Function Ultima() As Integer
         Return CInt(Azienda.Sql(Ditta.Db, "select max(numerotransazione) from partitadoppia").Rows(0)(0))
     End Function

@@ -15,16 +15,10 @@ Public Class SvisteIssue74gTests
 
     Public Sub New(ditta As Azienda)
         MyBase.New(ditta)
+        ContiTransitori()
+        ' A suppliers' ledger.
         If Azienda.Sql(Ditta.Db, "select IdConto from conti where IdConto = 7470").Rows.Count = 0 Then
-            ' The transit accounts of the closings (row 16 of TabellaContiUtili, row 10 of
-            ' TabellaContiUtiliTransfersHq) and a suppliers' ledger.
-            For Each conto In {New Object() {7450, "Transitorio patrimoniale", "Z.7450", 2}, New Object() {7460, "Transitorio economico", "Z.7460", 1}, New Object() {7470, "Fornitori", "D.7.4", 2}}
-                Azienda.Sql(Ditta.Db, "insert into conti (IdConto, NomeConto, ContoReport, IdChiave, IdProgetto, IdGruppoCoge, idgruppi, IdMastro, IDTipoConto) values (@p0, @p1, @p2, @p2, 10000001, 52, 'D.07', @p3, 1)", conto(0), conto(1), conto(2), conto(3))
-            Next
-            Azienda.Sql(Ditta.Db, "delete from TabellaContiUtili where id = 16")
-            Azienda.Sql(Ditta.Db, "insert into TabellaContiUtili (id, IDConto, Description) values (16, 7450, @p0)", "Transitorio")
-            Azienda.Sql(Ditta.Db, "delete from TabellaContiUtiliTransfersHq where id = 10")
-            Azienda.Sql(Ditta.Db, "insert into TabellaContiUtiliTransfersHq (id, IDConto, Description) values (10, 7460, @p0)", "Transitorio")
+            Azienda.Sql(Ditta.Db, "insert into conti (IdConto, NomeConto, ContoReport, IdChiave, IdProgetto, IdGruppoCoge, idgruppi, IdMastro, IDTipoConto) values (7470, @p0, 'D.7.4', 'D.7.4', 10000001, 52, 'D.07', 2, 1)", "Fornitori")
         End If
     End Sub
 

@@ -13,17 +13,7 @@ Public Class SvisteIssue74hTests
 
     Public Sub New(ditta As Azienda)
         MyBase.New(ditta)
-        If Azienda.Sql(Ditta.Db, "select IdConto from conti where IdConto = 7460").Rows.Count = 0 Then
-            ' The transit accounts that ChiusuraTrasfFondi needs to open (row 10 of
-            ' TabellaContiUtiliTransfersHq, row 16 of TabellaContiUtili).
-            For Each conto In {New Object() {7450, "Transitorio patrimoniale", "Z.745", 2}, New Object() {7460, "Transitorio economico", "Z.746", 1}}
-                Azienda.Sql(Ditta.Db, "insert into conti (IdConto, NomeConto, ContoReport, IdChiave, IdProgetto, IdGruppoCoge, idgruppi, IdMastro, IDTipoConto) values (@p0, @p1, @p2, @p2, 10000001, 52, 'D.07', @p3, 1)", conto(0), conto(1), conto(2), conto(3))
-            Next
-            Azienda.Sql(Ditta.Db, "delete from TabellaContiUtili where id = 16")
-            Azienda.Sql(Ditta.Db, "insert into TabellaContiUtili (id, IDConto, Description) values (16, 7450, @p0)", "Transitorio")
-            Azienda.Sql(Ditta.Db, "delete from TabellaContiUtiliTransfersHq where id = 10")
-            Azienda.Sql(Ditta.Db, "insert into TabellaContiUtiliTransfersHq (id, IDConto, Description) values (10, 7460, @p0)", "Transitorio")
-        End If
+        ContiTransitori()
     End Sub
 
     ''' <summary>Nairobi's project received 500.00 on the transfers account and nothing was posted on
