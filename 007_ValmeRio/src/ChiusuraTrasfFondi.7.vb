@@ -100,7 +100,7 @@ Partial Friend Class ChiusuraTrasfFondi
 
             rrcd4.Fields("idconto").Value = F_ContoInvii()
             rrcd4.Fields("IdGruppo").Value = Conto_Collegato(rrcd4.Fields("idconto").Value)
-            On Error Resume Next
+            On Error GoTo errore_
             rrcd4.Fields("DValuta").Value = 0
             rrcd4.Fields("AValuta").Value = 0
             'all'estero partiamo da valuta
@@ -158,7 +158,7 @@ Partial Friend Class ChiusuraTrasfFondi
 
             rrcd4.Fields("idconto").Value = F_IdContoTransitorioE()
             rrcd4.Fields("IdGruppo").Value = Conto_Collegato(rrcd4.Fields("idconto").Value)
-            On Error Resume Next
+            On Error GoTo errore_
             rrcd4.Fields("DValuta").Value = 0
             rrcd4.Fields("AValuta").Value = 0
             'all'estero partiamo da valuta
@@ -233,7 +233,7 @@ Partial Friend Class ChiusuraTrasfFondi
 
             rrcd4.Fields("idconto").Value = F_ContoInvii()
             rrcd4.Fields("IdGruppo").Value = Conto_Collegato(rrcd4.Fields("idconto").Value)
-            On Error Resume Next
+            On Error GoTo errore_
             rrcd4.Fields("DValuta").Value = 0
             rrcd4.Fields("AValuta").Value = 0
             ' The currency columns are copied from the national ones after the sign normalization,
@@ -290,7 +290,7 @@ Partial Friend Class ChiusuraTrasfFondi
 
             rrcd4.Fields("idconto").Value = F_IdContoTransitorioE()
             rrcd4.Fields("IdGruppo").Value = Conto_Collegato(rrcd4.Fields("idconto").Value)
-            On Error Resume Next
+            On Error GoTo errore_
             rrcd4.Fields("DValuta").Value = 0
             rrcd4.Fields("AValuta").Value = 0
             rrcd4.Fields("importodepositi").Value = rrcd4.Fields("eurodepositi").Value
@@ -314,7 +314,12 @@ salta1:
         rrcd1.Close()
         Exit Sub
 errore_:
-        Resume Next
+        MsgBox(Err.Description)
+        If rrcd4.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            If rrcd4.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
+            rrcd4.Close()
+        End If
+        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd1.Close()
     End Sub
 
 End Class
