@@ -125,6 +125,7 @@ Partial Class ChiusuraTrasfFondi
                 rrcd4.Fields("AValuta").Value = rrcd4.Fields("importoprelievi").Value * 0
                 rrcd4.Fields("Darerendiconto").Value = 0
                 rrcd4.Fields("AvereRendiconto").Value = 0
+                On Error GoTo errori
                 rrcd4.Update()
                 'fine TRAZZ
                 '2) ingresso in conto transitorio per giroconto (entrata)
@@ -182,6 +183,7 @@ Partial Class ChiusuraTrasfFondi
                 rrcd4.Fields("AValuta").Value = rrcd4.Fields("importoprelievi").Value * 0
                 rrcd4.Fields("Darerendiconto").Value = 0
                 rrcd4.Fields("AvereRendiconto").Value = 0
+                On Error GoTo errori
                 rrcd4.Update()
                 'fine TRAZZ
                 rrcd4.Close()
@@ -247,6 +249,7 @@ Partial Class ChiusuraTrasfFondi
                 rrcd4.Fields("AValuta").Value = rrcd4.Fields("importoprelievi").Value * 0
                 rrcd4.Fields("Darerendiconto").Value = 0
                 rrcd4.Fields("AvereRendiconto").Value = 0
+                On Error GoTo errori
                 rrcd4.Update()
                 'fine TRAZZ
                 rrcd4.AddNew()
@@ -302,11 +305,14 @@ Partial Class ChiusuraTrasfFondi
                 rrcd4.Fields("AValuta").Value = rrcd4.Fields("importoprelievi").Value * 0
                 rrcd4.Fields("Darerendiconto").Value = 0
                 rrcd4.Fields("AvereRendiconto").Value = 0
+                On Error GoTo errori
                 rrcd4.Update()
                 ' Advanced before closing rrcd4, so the next iteration reads the next group.
                 rrcd2.MoveNext()
                 rrcd4.Close()
+                On Error Resume Next
                 rrcd4.Close()
+                On Error GoTo errori
                 P_AggiornaLoco(iii, Id_SedeGlobale)
             Loop
         Else
@@ -383,6 +389,7 @@ Partial Class ChiusuraTrasfFondi
                 rrcd4.Fields("AValuta").Value = rrcd4.Fields("importoprelievi").Value * 0
                 rrcd4.Fields("Darerendiconto").Value = 0
                 rrcd4.Fields("AvereRendiconto").Value = 0
+                On Error GoTo errori
                 rrcd4.Update()
                 'fine TRAZZ
                 '2) ingresso in conto transitorio per giroconto (uscita)
@@ -435,6 +442,7 @@ Partial Class ChiusuraTrasfFondi
                 rrcd4.Fields("AValuta").Value = rrcd4.Fields("importoprelievi").Value * 0
                 rrcd4.Fields("Darerendiconto").Value = 0
                 rrcd4.Fields("AvereRendiconto").Value = 0
+                On Error GoTo errori
                 rrcd4.Update()
                 'fine TRAZZ
                 rrcd4.Close()
@@ -489,6 +497,7 @@ Partial Class ChiusuraTrasfFondi
                 rrcd4.Fields("AValuta").Value = rrcd4.Fields("importoprelievi").Value * 0
                 rrcd4.Fields("Darerendiconto").Value = 0
                 rrcd4.Fields("AvereRendiconto").Value = 0
+                On Error GoTo errori
                 rrcd4.Update()
                 'fine TRAZZ
                 rrcd4.AddNew()
@@ -538,6 +547,7 @@ Partial Class ChiusuraTrasfFondi
                 rrcd4.Fields("AValuta").Value = rrcd4.Fields("importoprelievi").Value * 0
                 rrcd4.Fields("Darerendiconto").Value = 0
                 rrcd4.Fields("AvereRendiconto").Value = 0
+                On Error GoTo errori
                 rrcd4.Update()
                 'fine TRAZZ
 
@@ -546,14 +556,17 @@ Partial Class ChiusuraTrasfFondi
                 P_AggiornaLoco(iii, Id_SedeGlobale)
             Loop
         End If
+chiudi:
             On Error Resume Next
+            If rrcd4.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
+            rrcd4.Close()
             rrcd2.Close()
         Exit Sub
-' After the message, execution continues with the statement after the one that failed. The entries
-' already updated stay written.
+' After the message, no further entries are posted, the entry being written is cancelled and both
+' recordsets are closed. The entries already updated stay written.
 errori:
 
         MsgBox(Err.Description)
-        Resume Next
+        Resume chiudi
     End Sub
 End Class
