@@ -92,7 +92,7 @@ Partial Friend Class Classificazione_coge
 
     End Sub
     Private Sub FormattaGC()
-        On Error Resume Next
+        On Error GoTo ErrFormattaGC
 
         Dim ch1, ch2, ch3 As Integer
         ch1 = Mastro_lungo()
@@ -161,6 +161,14 @@ Partial Friend Class Classificazione_coge
         Loop
         rrcd1.Close()
         ProgressBar1.Visible = False
+        Exit Sub
+ErrFormattaGC:
+        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        ProgressBar1.Visible = False
+        MsgBox(Err.Description)
     End Sub
 
     Private Function AbilitaOng() As Boolean
