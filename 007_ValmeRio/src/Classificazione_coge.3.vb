@@ -450,7 +450,7 @@ Partial Friend Class Classificazione_coge
                     ' "A.007.0012" gives Category "A.007".
                     size = CInt(Mastro_lungo() + Conto_lungo() + 2)
                     rrcd1!Category.Value = VB.Left(rrcd0.Fields("budgetitem").Value, size - 1)
-                    c = rrcd1!Number.Value
+                    c = rrcd0!Number1.Value
                     Stringa = FormatIntZero((c), SConto_lungo(), "0")
                     rrcd1!Number.Value = Stringa
                     rrcd1!Idmastro.Value = rrcd0!IdMacro.Value
