@@ -92,6 +92,7 @@ Partial Friend Class Classificazione_coge
 
         cn.Execute(sql)
         sql = " UPDATE tempConti" & ApriDbSede.NomePc & " SET  number=0  where number is null"
+        cn.Execute(sql)
         ' Runs only after the copy, so it sees the freshly loaded rows.
         Call Aggiorna()
         Call Aggiorna_idAreaBilaOng()
