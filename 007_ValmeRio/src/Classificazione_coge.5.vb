@@ -130,7 +130,7 @@ trovato:
 			
 			rrcd1.Fields("IdTipoConto").Value = rrcd0.Fields("IdTipoConto").Value
 			
-			rrcd1.Fields("idprogetto").Value = Id_Progetto
+			rrcd1.Fields("idprogetto").Value = 10000001
 			
 			rrcd1.Fields("IdGruppoCoge").Value = rrcd0.Fields("IdGruppoCoge").Value
 			
@@ -537,7 +537,7 @@ mancante2:
 	''' </summary>
 	Private Sub Command3_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command3.Click
 		
-		If IsNt(DataGrid1.Rows.Count) Then Exit Sub
+		If DataGrid1.Rows.Count = 0 OrElse DataGrid1.CurrentRow Is Nothing Then Exit Sub
 		
 		If Not MsgBox(S_SicuroCancella, MsgBoxStyle.Question + MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then Exit Sub
 		
