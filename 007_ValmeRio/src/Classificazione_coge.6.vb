@@ -43,7 +43,7 @@ Partial Friend Class Classificazione_coge
         End If
         If IsNt(Budgetitem.Text) Then
             MsgBox(S_NonCompleto)
-            Category.Focus()
+            Budgetitem.Focus()
             Errore = True
             Exit Sub
         End If
@@ -364,8 +364,8 @@ vbErrorHandler:
         If Not rrcd0.EOF Then
             C_idCodice = rrcd0.Fields("idCodice").Value
             If IsNt(C_idCodice) Then C_idCodice = 0
-            rrcd0.Close()
         End If
+        rrcd0.Close()
 
         sql = " select IdAutonumber as ID, "
         sql = sql & vbCrLf & "  idcodice +' ' +  conto as conto "
