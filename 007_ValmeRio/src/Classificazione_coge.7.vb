@@ -47,6 +47,8 @@ Partial Friend Class Classificazione_coge
                 ' still empty. The padded code is built only when all of them are filled and
                 ' within length.
                 If IsNt(DataCombo2.Text) Then
+                    DataCombo2.Enabled = True
+                    DataCombo2.Focus()
                 Else
                     If DataCombo2.Text = "" Then
                         DataCombo2.Enabled = True
