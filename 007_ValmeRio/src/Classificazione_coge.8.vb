@@ -110,7 +110,7 @@ Partial Class Classificazione_coge
 			sql &= vbCrLf & " WHERE (gruppicoge.idmacro =3) AND (gruppicoge.IDGruppi like 'C.IV.%.2')"
 
 			If Check1.Checked = True Then
-				sql &= vbCrLf & " AND not exists ("
+				sql &= vbCrLf & " AND (not exists ("
 				sql &= vbCrLf & "       select idcodice from gruppicogericlcee where"
 				sql &= vbCrLf & "              idcodice = gruppicoge.idgruppi"
 				sql &= vbCrLf & "              and idmacroconticoge = gruppicoge.idmacro"
@@ -118,7 +118,7 @@ Partial Class Classificazione_coge
 
 				sql &= vbCrLf & " OR ((SELECT COUNT(C.BudgetItem) AS Conta"
 				sql &= vbCrLf & "       FROM   gruppicoge AS C"
-				sql &= vbCrLf & " WHERE (BudgetItem = gruppicoge.BudgetItem)) > 1) "
+				sql &= vbCrLf & " WHERE (BudgetItem = gruppicoge.BudgetItem)) > 1)) "
 			End If
 		Else
 			If Check1.Checked = True Then
@@ -497,6 +497,8 @@ errorihandler:
 
 		If IsNothing.IsNt(DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("CDir").Value) = False Then
 			CheckCD.CheckState = CheckState.Checked
+		Else
+			CheckCD.CheckState = CheckState.Unchecked
 		End If
 
 		' The Cee list is limited to entries of the row's macro, so it must be loaded after
