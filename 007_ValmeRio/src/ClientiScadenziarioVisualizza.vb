@@ -114,9 +114,9 @@ PROC_ERR:
     End Sub
 	Private Sub Ridimensiona()
 		
-        ' Any failure from here on, such as a connection or query error, is skipped and the next
-        ' statement runs, so the grid can end up empty with no message.
-        On Error Resume Next
+        ' A failure while loading, such as a connection or query error, shows a message and
+        ' leaves the grid empty.
+        On Error GoTo PROC_ERR
         ' Each UNION branch fills one amount column and sets the other two to 0: invoice totals,
         ' instalments per due date, and payments per paid date. UNION drops rows that are fully
         ' identical across all nine columns.
@@ -247,6 +247,11 @@ PROC_ERR:
                 .Columns(i).ReadOnly = True
             Next
         End With
+        Exit Sub
+
+PROC_ERR:
+        DataGrid1.DataSource = Nothing
+        MsgBox(Err.Description)
 
     End Sub
 End Class
