@@ -9,8 +9,6 @@ Module CollegaTabelleLinked
         If Dir(Percorso_db) = "" Then
             Exit Sub
         End If
-        FormRefreshLinks.Show()
-        FormRefreshLinks.Refresh()
 
         Dim cat As New ADOX.Catalog
         Dim tbl As ADOX.Table
@@ -24,6 +22,8 @@ Module CollegaTabelleLinked
 
         ' No error handler is active yet, so a failure to open the file is raised to the caller.
         conn.Open()
+        FormRefreshLinks.Show()
+        FormRefreshLinks.Refresh()
         On Error Resume Next
 
         cat.ActiveConnection = conn
@@ -184,7 +184,8 @@ ERRORE:
 
         Exit Sub
 ERRORE:
-        Resume Next
+        FormRefreshLinks.Close()
+        Err.Raise(Err.Number, Err.Source, Err.Description)
 
     End Sub
 
@@ -223,9 +224,14 @@ ERRORE:
         conn = New ADODB.Connection
 
         conn.ConnectionString = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & Percorso_db & ";Persist Security Info=True"
-        ' Errors while opening are already ignored by the Resume Next set above, so the loop can
-        ' run on a connection that did not open.
+        ' Errors while opening are caught by the Resume Next set above; a connection that did not
+        ' open is reported and the routine stops.
         conn.Open()
+        If conn.State <> ADODB.ObjectStateEnum.adStateOpen Then
+            FormRefreshLinks.Close()
+            MsgBox(Err.Description)
+            Exit Sub
+        End If
         On Error Resume Next
 
         cat.ActiveConnection = conn
