@@ -108,7 +108,7 @@ Partial Friend Class ContabilizzaPdSedeMe
 	Private Sub ContabilizzaPdSedeMe_Resize(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Me.Resize
 		On Error Resume Next
 		DataGrid2.Width = Me.Width - 30
-		DataGrid2.Height = Me.Height - Me.Top - Frame2.Height + 40 - Label21.Height - 100
+		DataGrid2.Height = Me.Height - DataGrid2.Top - Frame2.Height + 40 - Label21.Height - 100
 		Frame2.SetBounds((Frame2.Left), DataGrid2.Height + DataGrid2.Top + 10, 0, 0, Windows.Forms.BoundsSpecified.X Or Windows.Forms.BoundsSpecified.Y)
 		Label21.Width = Me.Width
 		Label21.SetBounds(0, 0, Me.Width, 0, Windows.Forms.BoundsSpecified.X Or Windows.Forms.BoundsSpecified.Y Or Windows.Forms.BoundsSpecified.Width)
@@ -194,7 +194,7 @@ pippo1:
 			If i > 0 Then
 				Stringa = Mid(rrcd0.Fields("Badge").Value, p, i - p)
 			Else
-				Stringa = Mid(rrcd0.Fields("Badge").Value, 1, Len(rrcd0.Fields("Description").Value))
+				Stringa = Mid(rrcd0.Fields("Badge").Value, p)
 			End If
 			Stringa = Replace(Stringa, ".", " ")
 			sql = "select idcontatto "
@@ -247,7 +247,7 @@ pippo0:
 		Exit Function
 Errore_:
 		MsgBox("Code is missing")
-		Resume pippo0
+		GoTo pippo0
 	End Function
 	Private Sub ContabilizzaPdSedeMe_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
 		Me.Text = Trim(Nome_Azienda) & "  -  Prireno - Contoso Ledger Tools"
@@ -455,6 +455,8 @@ Etchk_Keys:
 				' and contra accounts must differ, and the project, currency and both accounts
 				' must be set. A row that jumps to Prossimo is not deleted.
 				If Not IsDate(DataGrid2.Rows(C_rig).Cells("DataDoc").Value) Then GoTo Prossimo
+				If IsNt(DataGrid2.Rows(C_rig).Cells("idconto").Value) Then GoTo Prossimo
+				If IsNt(DataGrid2.Rows(C_rig).Cells("IdContoCP").Value) Then GoTo Prossimo
 				If DataGrid2.Rows(C_rig).Cells("idconto").Value = _
 					DataGrid2.Rows(C_rig).Cells("IdContoCP").Value Then GoTo Prossimo
 				If IsNt(DataGrid2.Rows(C_rig).Cells("idprogetto").Value) Then GoTo Prossimo
@@ -734,11 +736,11 @@ Etchk_Keys:
 						rrcd11.Fields("idconto").Value = DataGrid2.Rows(C_rig).Cells("IdContoCP").Value
 						rrcd11.Fields("idContatto").Value = 0
 					Else
-						If Not IsNt(DataGrid2.Rows(C_rig).Cells("idContatto").Value) And _
+						If Not IsNt(DataGrid2.Rows(C_rig).Cells("idContattoCp").Value) And _
 							F_ContoDebitoAanagrafica(DataGrid2.Rows(C_rig).Cells("IdContoCP").Value) Then
 							rrcd11.Fields("idContatto").Value = _
-													   DataGrid2.Rows(C_rig).Cells("idContatto").Value
-							rrcd11.Fields("idconto").Value = IdContoRiLeggi(DataGrid2.Rows(C_rig).Cells("idContatto").Value)
+													   DataGrid2.Rows(C_rig).Cells("idContattoCp").Value
+							rrcd11.Fields("idconto").Value = IdContoRiLeggi(DataGrid2.Rows(C_rig).Cells("idContattoCp").Value)
 						End If
 					End If
 					rrcd11.Fields("IdGruppo").Value = Conto_Collegato(rrcd11.Fields("idconto").Value)
