@@ -78,7 +78,7 @@ Private Function QuerySql() As String
         SQL = SQL & vbCrLf & " ImportaDaXlsMe" & NomePc & ".Conto, "
         SQL = SQL & vbCrLf & " conti.contoreport + ' ' + conti.NomeConto, "
         SQL = SQL & vbCrLf & " ImportaDaXlsMe" & NomePc & ".Badge, "
-        SQL = SQL & vbCrLf & " B1.Nomesocietà, "
+        SQL = SQL & vbCrLf & " B1.Nomesocietà AS NomeContatto, "
 
         SQL = SQL & vbCrLf & " ImportaDaXlsMe" & NomePc & ".Description, "
         SQL = SQL & vbCrLf & " ImportaDaXlsMe" & NomePc & ".Ref_Nr, "
@@ -200,7 +200,7 @@ RB:
         KKrrcd_1.Open(TblInput3, , ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If KKrrcd_1.EOF Then
             MsgBox("Code is missing")
-            Resume BC
+            GoTo BC
         End If
 
         KKrrcd_1.MoveFirst()
@@ -335,7 +335,7 @@ ErrLoad:
     Dim PrimoDocumento As Integer
     Dim RowCount As Integer
     Dim C As Boolean
-    Dim id As Short
+    Dim id As Long
     Dim sql As String
 
     If MsgBox("Start import?", MsgBoxStyle.YesNo) = MsgBoxResult.No Then
@@ -351,7 +351,7 @@ ErrLoad:
     Passi = RowCount
         Passo_attuale = 0
     ProgressBar1.Visible = True
-    If Passi = 1 Then
+    If Passi <= 1 Then
         ProgressBar1.Value = CInt(ProgressBar1.Maximum / 2)
     Else
         ProgressBar1.Value = CInt(ProgressBar1.Maximum / Passi)
@@ -617,9 +617,9 @@ ErrLoad:
                     End If
                     rrcd11("idconto").Value = DataGrid2.Rows(C_rig).Cells("IdContoCP").Value
                     rrcd11("idContatto").Value = 0
-                ElseIf Not IsNt(DataGrid2.Rows(C_rig).Cells("idContatto").Value) And F_ContoDebitoAanagrafica(DataGrid2.Rows(C_rig).Cells("IdContoCP").Value) Then
-                    rrcd11("idContatto").Value = DataGrid2.Rows(C_rig).Cells("idContatto").Value
-                    rrcd11("idconto").Value = IdContoRiLeggi(DataGrid2.Rows(C_rig).Cells("idContatto").Value)
+                ElseIf Not IsNt(DataGrid2.Rows(C_rig).Cells("idContattoCp").Value) And F_ContoDebitoAanagrafica(DataGrid2.Rows(C_rig).Cells("IdContoCP").Value) Then
+                    rrcd11("idContatto").Value = DataGrid2.Rows(C_rig).Cells("idContattoCp").Value
+                    rrcd11("idconto").Value = IdContoRiLeggi(DataGrid2.Rows(C_rig).Cells("idContattoCp").Value)
                 End If
                 rrcd11("IdGruppo").Value = Conto_Collegato(rrcd11("idconto").Value)
                 rrcd11("idprogetto").Value = Progetto_Collegato(rrcd11("idconto").Value)
