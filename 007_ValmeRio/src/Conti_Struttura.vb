@@ -88,6 +88,7 @@ errorHandler:
 		On Error Resume Next
 		Ridimensiona()
 		Visualizza()
+		Azzera()
 	End Sub
 	Private Sub Command2_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command2.Click
 		' Salvataggio only ever sets errore, so it has to be cleared before the call.
@@ -120,7 +121,7 @@ errorHandler:
 		EseguiSqlComm(sql)
 
 		On Error Resume Next
-		Ridimensiona()
+		Azzera()
 	End Sub
 
 	Private Sub DataCombo1_KeyUp(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles DataCombo1.KeyUp
