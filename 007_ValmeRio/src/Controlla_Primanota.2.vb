@@ -183,6 +183,7 @@ Partial Module Controlla_primanota
             sql = "Update NoteDiDebito set DataNotaDebito = null WHERE NoteDiDebito.IdNumeroTransazioneRegistrato = " & NumeroPn
             sql = sql & vbCrLf & " And IdSedeRegistrato = "
             sql = sql & SedePn
+            EseguiSqlComm(sql)
 
             ' Debit notes registered by this entry are unlinked, not deleted, so they can be
             ' registered again.
