@@ -50,7 +50,7 @@ Module Controlla_correzione_Buste
 
         tblinput1 = "SELECT * FROM BustePaga2024 WHERE NumeroTransazione = "
         tblinput1 = tblinput1 + CStr(N_transizioneRipartita)
-        If IsNt(Sede_Passaggio) = False Then
+        If IsNt(Sede_PassaggioRipartita) = False Then
             tblinput1 = tblinput1 + " And IdSede = " + CStr(Sede_PassaggioRipartita)
         End If
 
@@ -94,7 +94,7 @@ Module Controlla_correzione_Buste
 
         tblinput1 = "SELECT * FROM BustePaga2024 WHERE NumeroTransazione = "
         tblinput1 = tblinput1 + CStr(Nr)
-        If IsNt(Sede_Passaggio) = False Then
+        If IsNt(NrSede) = False Then
             tblinput1 = tblinput1 + " And IdSede = " + CStr(NrSede)
         End If
 
@@ -197,7 +197,7 @@ Module Controlla_correzione_Buste
 
         tblinput1 = "SELECT * FROM BustePaga2024 WHERE NumeroTransazione = "
         tblinput1 = tblinput1 + CStr(N_transizioneRipartita)
-        If IsNt(Sede_Passaggio) = False Then
+        If IsNt(Sede_PassaggioRipartita) = False Then
             tblinput1 = tblinput1 + " And IdSede = " + CStr(Sede_PassaggioRipartita)
         End If
 
@@ -379,6 +379,8 @@ ControlErr:
             Controlla_Donazioni = True
             N_riga = RrStr.Fields("IdAutonumber").Value
             RrStr.Close()
+        Else
+            RrStr.Close()
         End If
         Exit Function
 ControlErr:
@@ -402,10 +404,12 @@ ControlErr:
             Exit Function
         End If
 
-        C_ContP = RrStr.Fields("IdDonazioneRicevuta").Value
-        If IsNt(C_ContP) = True Then
+        If IsNt(RrStr.Fields("IdDonazioneRicevuta").Value) = False Then C_ContP = RrStr.Fields("IdDonazioneRicevuta").Value
+        If IsNt(RrStr.Fields("IdDonazioneRicevuta").Value) = True Then
             Controlla_DonazioniLibere = True
             N_riga = RrStr.Fields("IdAutonumber").Value
+            RrStr.Close()
+        Else
             RrStr.Close()
         End If
         Exit Function
@@ -1377,8 +1381,8 @@ ControlErr:
     ''' </summary>
     Public Sub CaricaTempRipartizioniBis()
         Stringa = "TempLgg" + NomePc
-        ' Resume Next covers the whole routine, so a failure while loading is skipped without
-        ' notice.
+        ' Resume Next covers dropping and creating TempLgg. From the load on, an error shows its
+        ' text and Resume Next continues with the next statement.
         On Error Resume Next
         sql = " drop TABLE " + Stringa
         EseguiSqlComm(sql)
@@ -1438,6 +1442,7 @@ ControlErr:
         sql = sql + vbCrLf + ",[NrPr] nvarchar(20) NULL"
         sql = sql + vbCrLf + " )"
         EseguiSqlComm(sql)
+        On Error GoTo ControlErr
         ' With no origin set, the freshly emptied TempLgg is left in place.
         If IsNt(N_transizioneRipartita) = True Or IsNt(Sede_PassaggioRipartita) = True Then Exit Sub
 
@@ -1578,6 +1583,10 @@ ControlErr:
         RrRipOr = Nothing
         rrcd1.Close()
 
+        Exit Sub
+ControlErr:
+        MsgBox(Err.Description)
+        Resume Next
     End Sub
     Public Sub CaricaTempRipartizioni()
 
