@@ -666,15 +666,23 @@ Partial Module Controlla_primanota
         sql = sql & vbCrLf & "     ,IDGruppiP"
         sql = sql & vbCrLf & "FROM Partitadoppia"
         sql = sql & vbCrLf & "where exists (Select NumeroTransazione FROM   TABApertureDaCancellare  where numeroTransazione = partitadoppia.numeroTransazione) and idsede = 1"
+        On Error Resume Next
+        Err.Clear()
         cn.Execute(sql)
+        Dim ErroreCopia As Boolean = (Err.Number <> 0)
+        If ErroreCopia Then
+            MsgBox(Err.Description)
+            SalvaInTxtComando(sql)
+        End If
+        On Error GoTo L0
 
         ' This removes every IdSede 1 line whose NumeroTransazione is in the list, whatever its
         ' account, contact or date, so the lines of those transactions on the opening account go
         ' as well. Matching is on the number alone. The WHERE must stay identical to the archive
         ' copy above so that exactly the archived rows are deleted. If that copy failed, the
-        ' handler resumes here and the delete still runs.
+        ' delete is skipped.
         sql = "DELETE FROM    Partitadoppia where exists (Select NumeroTransazione FROM   TABApertureDaCancellare where numeroTransazione = partitadoppia.numeroTransazione) and idsede = 1"
-        cn.Execute(sql)
+        If Not ErroreCopia Then cn.Execute(sql)
         ' This is the opening total per account and contact after the deletions. SUM over no
         ' remaining rows gives NULL, so NULL here means every opening-date line of that pair was
         ' removed.
@@ -1063,7 +1071,8 @@ Partial Module Controlla_primanota
         sql = ""
 
         sql = "INSERT INTO PartitadoppiaApertureCanc "
-        sql = sql & vbCrLf & "(NumeroTransazione"
+        sql = sql & vbCrLf & "(idTransazione "
+        sql = sql & vbCrLf & "     ,NumeroTransazione"
         sql = sql & vbCrLf & "     ,IdSede"
         sql = sql & vbCrLf & "     ,DataTransazione"
         sql = sql & vbCrLf & "     ,DataReport"
@@ -1135,7 +1144,8 @@ Partial Module Controlla_primanota
         sql = sql & vbCrLf & "     ,IdEconP "
         sql = sql & vbCrLf & "     ,IDGruppiP)"
         sql = sql & vbCrLf & "SELECT "
-        sql = sql & vbCrLf & " NumeroTransazione"
+        sql = sql & vbCrLf & "     idTransazione"
+        sql = sql & vbCrLf & "     ,NumeroTransazione"
         sql = sql & vbCrLf & "     ,IdSede"
         sql = sql & vbCrLf & "     ,DataTransazione"
         sql = sql & vbCrLf & "     ,DataReport"
