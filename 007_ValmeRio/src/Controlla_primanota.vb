@@ -21,6 +21,7 @@ Partial Module Controlla_primanota
         sql = sql & vbCrLf & " and ( spunta = -1 or spunta=1) "
 
         k.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+        If Err.Number <> 0 Then Exit Function
 
         ' One matching row is enough to return true.
         If k.EOF = False Then
