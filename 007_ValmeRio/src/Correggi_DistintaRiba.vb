@@ -108,6 +108,7 @@ Partial Class Correggi_DistintaRiba
                     If rrcd0.EOF = True Then Exit Do
 
                     rrcd0.MoveNext()
+                    Continue Do
 
                 Case 0
                     Do While rrcd0.EOF = False
@@ -265,7 +266,7 @@ lasciato:
 errori:
 
         MsgBox(Err.Description)
-        Resume Next
+        Resume lasciato
 
     End Sub
 	
@@ -433,7 +434,7 @@ errori:
             rrcd0.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             On Error Resume Next
             CodAbi = rrcd0.Fields("Abi").Value
-            CodAbi = FormatIntZero(CodAbi, 52, "0")
+            CodAbi = FormatIntZero(CodAbi, 5, "0")
             On Error Resume Next
 
 
@@ -452,7 +453,7 @@ errori:
             EseguiSqlComm(sql)
             sql = "update ribadistinte set MioABI = '" & CodAbi & "' where numerodistinta = " & Id_Distinta
             EseguiSqlComm(sql)
-            sql = "update ribadistinte set MioABI = '" & CodAbi & "' where numerodistinta = " & Id_Distinta
+            sql = "update ribadistinte set MioCAB = '" & CodCab & "' where numerodistinta = " & Id_Distinta
             EseguiSqlComm(sql)
             sql = "update ribadistinte set MioCCORRENTE = '" & MioCCorrente & "' where numerodistinta = " & Id_Distinta
             EseguiSqlComm(sql)
@@ -469,6 +470,7 @@ errori:
         End If
 
 
+        On Error GoTo errori
         dirSelected = ScegliFolder.BrowseFolder(FolderBrowserDialog1)
         If IsNt(dirSelected) Then Exit Sub
         Stringa = Replace(dirSelected, "\\", "\")
@@ -480,6 +482,9 @@ errori:
         Call CreaStampaDistintaRiba(Id_Distinta)
 
         Call AccessReport(Percorso_db, "DistintaStampa", 2)
+        Exit Sub
+errori:
+        MsgBox(Err.Description)
 
 
 
@@ -600,7 +605,7 @@ errori:
 	
 	Private Sub DescrizionePagamento_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DescrizionePagamento.Enter
 		With DescrizionePagamento
-			If IsNt(DescrizionePagamento) Then DescrizionePagamento.Text = "Distinta  del " & DataTransazione.Text
+			If IsNt(DescrizionePagamento.Text) Then DescrizionePagamento.Text = "Distinta  del " & DataTransazione.Text
 			.Select(0, Microsoft.VisualBasic.Len(.Text))
 		End With
 	End Sub
@@ -654,8 +659,8 @@ errori:
 		Call Azzera_Riga()
 		Registrato = False
 		
-		Call CaricaConti()
 		Call CaricaValoriControlli.CaricaCB(Me.DataCombo3, "SELECT  IdContatto, mnemo + ' ' + NomeSocietà as NomeSocietà, IdTipoAnagrafica From contatti  where (annullato =0 or annullato is null) ORDER BY NomeSocietà", "nomesocietà", "idcontatto")
+		Call CaricaConti()
 		
 		
 		Call CaricaValoriControlli.CaricaCB(DataCombo1, "SELECT  IdContatto, mnemo + ' ' + NomeSocietà as NomeSocietà, IdTipoAnagrafica From contatti  where (annullato =0 or annullato is null) ORDER BY NomeSocietà", "nomesocietà", "idcontatto")
@@ -756,7 +761,7 @@ errori:
             rrcd0.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             On Error Resume Next
             CodAbi = rrcd0.Fields("Abi").Value
-            CodAbi = FormatIntZero(CodAbi, 52, "0")
+            CodAbi = FormatIntZero(CodAbi, 5, "0")
             On Error Resume Next
 
             CodCab = rrcd0.Fields("Cab").Value
@@ -775,7 +780,7 @@ errori:
 
             sql = "update ribadistinte set MioABI = '" & CodAbi & "' where numerodistinta = " & Id_Distinta
             EseguiSqlComm(sql)
-            sql = "update ribadistinte set MioABI = '" & CodAbi & "' where numerodistinta = " & Id_Distinta
+            sql = "update ribadistinte set MioCAB = '" & CodCab & "' where numerodistinta = " & Id_Distinta
             EseguiSqlComm(sql)
             sql = "update ribadistinte set MioCCORRENTE = '" & MioCCorrente & "' where numerodistinta = " & Id_Distinta
             EseguiSqlComm(sql)
@@ -990,7 +995,7 @@ End Sub
                 .Fields("dataTransazione").Value = DataTransazione.Text
                 .Fields("Description").Value = "Ri.Ba. al " & DataGrid2.Rows(C_rig).Cells("DataScadenza").Value
                 .Fields("Description").Value = .Fields("Description").Value & " Fatt. " & DataGrid2.Rows(C_rig).Cells("NFatture").Value
-                .Fields("Description").Value = Microsoft.VisualBasic.Left(.Fields("Description").Value, Microsoft.VisualBasic.Len(.Fields("Description").Value) - 2) & Replace(Microsoft.VisualBasic.Right(.Fields("Description").Value, 3), " - ", "")
+                .Fields("Description").Value = Microsoft.VisualBasic.Left(.Fields("Description").Value, Microsoft.VisualBasic.Len(.Fields("Description").Value) - 3) & Replace(Microsoft.VisualBasic.Right(.Fields("Description").Value, 3), " - ", "")
                 .Fields("Ref_Nr").Value = ""
                 .Fields("idContatto").Value = DataGrid2.Rows(C_rig).Cells("idFornitore").Value
                 .Fields("idconto").Value = ((Funzioni_leggi_conto_fornitori.IdContoRiLeggi(.Fields("idContatto").Value)))
@@ -1103,7 +1108,7 @@ errori:
 		End If
 		
 		If Not IsNt(DataGrid2.Rows(C_rig).Cells("Nfattura").Value) Then
-			Fatture.Text = Microsoft.VisualBasic.Left(DataGrid2.Rows(C_rig).Cells("NFatture").Value, Microsoft.VisualBasic.Len(DataGrid2.Rows(C_rig).Cells("NFatture").Value) - 2) & Replace(Microsoft.VisualBasic.Right(DataGrid2.Rows(C_rig).Cells("NFatture").Value, 3), " - ", "")
+			Fatture.Text = Microsoft.VisualBasic.Left(DataGrid2.Rows(C_rig).Cells("NFatture").Value, Microsoft.VisualBasic.Len(DataGrid2.Rows(C_rig).Cells("NFatture").Value) - 3) & Replace(Microsoft.VisualBasic.Right(DataGrid2.Rows(C_rig).Cells("NFatture").Value, 3), " - ", "")
 		End If
 		
 		If Not IsNt(DataGrid2.Rows(C_rig).Cells("DataScadenza").Value) Then
@@ -1453,15 +1458,15 @@ EventExitSub:
             .REFE = Microsoft.VisualBasic.Space(20).ToCharArray
             .REFE = Microsoft.VisualBasic.Mid(StringaDistinta, 1, 20).ToCharArray
             .filler17 = Microsoft.VisualBasic.Space(6).ToCharArray
-            .REFF = FormatIntZero(QuanteRiba, 7, "0").ToCharArray
+            .REFF = FormatIntZero(NumeroRibaDistinta, 7, "0").ToCharArray
             .REFG = CStr(0).ToCharArray
             Dim ImportoNumerico As Double
             ImportoNumerico = CDbl(ImportoDistinta.Text)
-            StringaImporto = CStr(Int(ImportoNumerico * 100))
+            StringaImporto = CStr(Int(Math.Round(ImportoNumerico * 100)))
 
             .REFG = FormatIntZero(StringaImporto, 15, "0").ToCharArray
             .REFH = "000000000000000".ToCharArray
-            StringaNumeroRecord = CStr(2 + (QuanteRiba * 7))
+            StringaNumeroRecord = CStr(2 + (NumeroRibaDistinta * 7))
             .REFI = FormatIntZero(StringaNumeroRecord, 7, "0").ToCharArray
             .filler18 = Microsoft.VisualBasic.Space(14).ToCharArray
             .REFJ = "E".ToCharArray
