@@ -59,16 +59,23 @@ Friend Class CorrezioneAcquistiPagamenti
         ' The purchase id is read by column name, so it does not depend on column order.
         Id_Acquisto = DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("IdAcquisto").Value
         sql = "select * from acquisti where idacquisto = " & Id_Acquisto
+        Err.Clear()
         rrcd0.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+        If Err.Number <> 0 Then
+            Cursor = Cursors.Default
+            Exit Sub
+        End If
         If Not rrcd0.EOF Then
+            N_transizione = 0
+            Sede_Passaggio = 0
             N_transizione = rrcd0.Fields("NumeroTransazione").Value
             Sede_Passaggio = rrcd0.Fields("idsedelocale").Value
         Else
             rrcd0.Close()
             Exit Sub
         End If
-        If IsNt(Sede_Passaggio) Or IsNt(N_transizione) Then Exit Sub
         Call Close_rrcd()
+        If IsNt(Sede_Passaggio) Or IsNt(N_transizione) Then Exit Sub
         Cursor = Cursors.AppStarting
         ' Errore is cleared first so only a failure raised during this correction stops the next
         ' form from opening.
