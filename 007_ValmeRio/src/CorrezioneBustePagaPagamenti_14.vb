@@ -258,13 +258,13 @@ Prosegui:
         sql = sql & vbCrLf & " T.id "
 
         ' NOT binds tighter than OR, so a row shows when net and withdrawals differ or when there
-        ' are no payments at all (sum is Null). Because T.id is grouped, each payment row is
-        ' compared alone: a 1,000.00 payslip settled by two 500.00 payments shows both rows.
+        ' are no payments at all (sum is Null). The net is compared with the total of all payments
+        ' on the payslip: a 1,000.00 payslip settled by two 500.00 payments is not shown.
         If Check1.CheckState = System.Windows.Forms.CheckState.Checked Then
             sql = sql & vbCrLf & " having "
             sql = sql & vbCrLf & " not"
             sql = sql & vbCrLf & " sum(B.NettoInBusta)"
-            sql = sql & vbCrLf & " = sum(T.ImportoPrelievi)  "
+            sql = sql & vbCrLf & " = (select sum(P.ImportoPrelievi) from busteTestaPagamento AS P where P.IDbusta = B.IDbusta)  "
             sql = sql & vbCrLf & " or sum(T.ImportoPrelievi) is null"
         End If
         sql = sql & vbCrLf & " order by"
