@@ -224,7 +224,7 @@ Friend Class CorrezioneBustePagamenti
         C_ValutaPagamento = DataCombo3.SelectedValue
         DataCombo3.Text = DataCombo3.GetItemText(DataCombo3.SelectedItem)
 
-        If Not IsNt(C_Valuta) Then
+        If Not IsNt(C_ValutaPagamento) Then
             Acconti.Enabled = True
             Acconti.Focus()
         Else
@@ -602,7 +602,7 @@ Friend Class CorrezioneBustePagamenti
             ' The stored description is "Pag." followed by the payslip detail description, not the
             ' text typed in DescrizionePagamento.
             .Fields("Description").Value = "Pag." & DataCombo2.Text
-            If C_Valuta > 1001 Then
+            If C_ValutaPagamento > 1001 Then
                 ' Only one of importoprelievi and europrelievi is non-zero per row, which lets
                 ' Totale_busta add the two sums together.
                 .Fields("importoprelievi").Value = Acconti.Text
@@ -1083,12 +1083,12 @@ Uscita:
         sql += vbCrLf + " inner join  gruppicoge on conti.idgruppocoge=gruppicoge.idgruppo "
         sql += vbCrLf + " where  "
 
-        sql += vbCrLf + " (Conti.idgruppi like 'C.IV%' and idmastro = 3)"
+        sql += vbCrLf + " ((Conti.idgruppi like 'C.IV%' and idmastro = 3)"
         If Not IsNt(F_AnticipiEspatriati) Then sql += vbCrLf + " or " & "(Conti.idconto = " & F_AnticipiEspatriati & ")"
         If Not IsNt(F_AnticipiItalia) Then sql += vbCrLf + " or " & "(Conti.idconto = " & F_AnticipiItalia & ")"
         If Not IsNt(F_ContoFdoGaranzia) Then sql += vbCrLf + " or " & "(Conti.idconto = " & F_ContoFdoGaranzia & ")"
         Stringa = ".0"
-        sql += vbCrLf + " and not (IdChiave Like '%" & Stringa & "')"
+        sql += vbCrLf + " ) and not (IdChiave Like '%" & Stringa & "')"
         sql += vbCrLf + " order by conti.NomeConto"
         CaricaCB(DCBItem, sql, "NomeConto", "idconto")
 
