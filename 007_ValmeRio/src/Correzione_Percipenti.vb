@@ -28,6 +28,7 @@ Friend Class Correzione_Percipenti
 		' Re-entering the collaborator box resets both the collaborator and the date, so nothing
 		' from the previous choice carries over.
 		C_Contatto = 0
+		Id_percipienti = 0
 		DataCombo3.Text = ""
 		DataCombo1.Text = ""
 		DataCombo3.Select(0, Len(DataCombo3.Text))
@@ -228,17 +229,18 @@ Friend Class Correzione_Percipenti
 			End If
 			With rrcd1
 				sql = "Select * from PercipientiTestaPagamento where idPercipienti = " & Id_percipienti
+				Sede_Passaggio = Id_sede
 				.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic, -1)
 				If .EOF = False Then
 					N_transizione = .Fields("numerotransazione").value
 					Sede_Passaggio = .Fields("idsede").value
 				End If
 				.Close()
-				' This uses the payment's transaction number but the header's site. If no payment
-				' row exists, N_transizione still holds the invoice's number and the delete
+				' This uses the payment's transaction number and site. If no payment row exists,
+				' N_transizione and the site still hold the invoice's values and the delete
 				' repeats the earlier one.
 				TblInput = "delete from partitadoppia where NumeroTransazione = " & N_transizione
-				TblInput = TblInput & " and idsede = " & Id_sede
+				TblInput = TblInput & " and idsede = " & Sede_Passaggio
 				EseguiSqlComm(TblInput)
 				TblInput = "delete from PercipientiTestaPagamento where idPercipienti = " & Id_percipienti
 				EseguiSqlComm(TblInput)
