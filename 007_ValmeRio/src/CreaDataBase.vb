@@ -214,13 +214,13 @@ L0:
         Exit Sub
 L1:
 
-        ' The error text is shown before the restart, so the user sees each failure even though
-        ' the procedure retries.
-        MsgBox(Err.Description)
+        ' The error text is shown before any restart, so the user sees each failure and chooses
+        ' whether the procedure retries or gives up.
+        If MsgBox(Err.Description, MsgBoxStyle.RetryCancel) <> MsgBoxResult.Retry Then Exit Sub
 
         ' After the message, execution jumps back to L0, so every error restarts from the drop
         ' step and rebuilds the database from scratch. An error that happens again shows its
-        ' message again and restarts again.
+        ' message again and restarts again only if the user chooses Retry.
         Resume L0
     End Sub
 End Module
