@@ -47,7 +47,7 @@ Partial Module CreaTabelle_14
             .Open(sql, cn_Synchro, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
             If .EOF Then .AddNew()
             .Fields("idordine").Value = 2
-            .Fields("IT").Value = "Installments"
+            .Fields("IT").Value = "Rate"
             .Fields("EN").Value = "Installments"
             .Update()
             .Close()
