@@ -48,7 +48,8 @@ Partial Module CreaTabelle_14
         sql += vbCrLf & " , Par1_4 Nvarchar(2) NULL, Par2_4 Nvarchar(3) NULL, Par3_4 Nvarchar(3) NULL, Par4_4 Nvarchar(3) NULL, Par5_4 Nvarchar(3) NULL, IdGruppi_4 Nvarchar(20) NULL, NomeConto_4 Nvarchar(100) NULL"
         sql += vbCrLf & " , Par1_5 Nvarchar(2) NULL, Par2_5 Nvarchar(3) NULL, Par3_5 Nvarchar(3) NULL, Par4_5 Nvarchar(3) NULL, Par5_5 Nvarchar(3) NULL, IdGruppi_5 Nvarchar(20) NULL, NomeConto_5 Nvarchar(100) NULL"
         sql += vbCrLf & ")"
-        cn_Synchro.Execute(sql)
+        Ssql = sql
+        cn_Synchro.Execute(Ssql)
         Ssql = "CREATE TABLE  BilancioRiclETSConnOneriCee ("
         Ssql += vbCrLf & " IdNum int NOT NULL  "
         Ssql += vbCrLf & " ,IdQuadro int NULL"
