@@ -5,7 +5,7 @@ Partial Module CreaTabelle_14
     ''' place.
     ''' </summary>
     Private Sub Blocco1()
-        ' Any error jumps to errore, which reconnects and sends the failing statement again.
+        ' Any error jumps to errore, which saves the failing statement and reconnects.
         ' Execution then goes on with the next table.
         On Error GoTo errore
 1:      Ssql = "CREATE TABLE  ElencoTabelleFormSynchro ("
@@ -661,8 +661,8 @@ errore:
         ' must end with a separator for the string to parse. The retry runs against CogeDb,
         ' whatever database the old connection used.
         cn_Synchro.Open(ConnServer & "database=" & CogeDb)
-        ' Resume goes back to the Execute that failed, not the one after it, so the same command
-        ' is sent again. A command that fails on every attempt repeats this cycle with no limit.
-        Resume
+        ' Resume Next skips the Execute that failed and goes on with the statement after it, so
+        ' the routine moves to the next table.
+        Resume Next
     End Sub
 End Module
