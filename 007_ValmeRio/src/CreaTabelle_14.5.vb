@@ -409,9 +409,9 @@ Partial Module CreaTabelle_14
         Ssql += vbCrLf & " ,Imponibile DECIMAL (18,2)  NULL"
         ' These defaults apply only when an insert leaves the column out. Rows written with an
         ' explicit value keep that value.
-        Ssql += vbCrLf & " ,AlInps DECIMAL (18,2)  NOT NULL  DEFAULT ((2884 + 919) / 100)"
-        Ssql += vbCrLf & " ,AlInail DECIMAL (18,2)  NOT NULL  DEFAULT (220 / 100)"
-        Ssql += vbCrLf & " ,AlInpsDip DECIMAL (18,2)  NOT NULL  DEFAULT (919 / 100)"
+        Ssql += vbCrLf & " ,AlInps DECIMAL (18,2)  NOT NULL  DEFAULT ((2884 + 919) / 100.0)"
+        Ssql += vbCrLf & " ,AlInail DECIMAL (18,2)  NOT NULL  DEFAULT (220 / 100.0)"
+        Ssql += vbCrLf & " ,AlInpsDip DECIMAL (18,2)  NOT NULL  DEFAULT (919 / 100.0)"
         Ssql += vbCrLf & " ,AlInailDip DECIMAL (18,2)  NOT NULL  DEFAULT (0)"
         Ssql += vbCrLf & " ,CostoOrario decimal (18,3)  NULL"
         Ssql += vbCrLf & " ,InpsOrario decimal (18,3)  NULL"
