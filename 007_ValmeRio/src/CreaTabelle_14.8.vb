@@ -429,7 +429,7 @@ Partial Module CreaTabelle_14
         Ssql = Ssql & vbCrLf & " ,DataDecorrenza smalldatetime NULL"
         Ssql = Ssql & vbCrLf & " ,DataPagamento smalldatetime NULL"
         Ssql = Ssql & vbCrLf & " ,Capitale int NULL"
-        Ssql = Ssql & vbCrLf & " ,TassoPassivo numeric (9,0)  NULL"
+        Ssql = Ssql & vbCrLf & " ,TassoPassivo Decimal (18,2) NULL "
         Ssql = Ssql & vbCrLf & " ,RataNr smallint NULL"
         Ssql = Ssql & vbCrLf & " ,NrRate smallint NULL"
         Ssql = Ssql & vbCrLf & " ,Interessi int NULL"
