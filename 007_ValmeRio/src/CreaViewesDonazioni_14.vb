@@ -51,8 +51,8 @@ Module CreaViewesDonazioni_14
         cn.Execute(sql)
         Exit Sub
 AnalisiAnagrafiche:
-        ' A failed create is ignored and the sub ends without raising an error.
-        Resume Next
+        ' A failed create is passed back to the caller as an error.
+        Err.Raise(Err.Number, Err.Source, Err.Description)
 
     End Sub
 
