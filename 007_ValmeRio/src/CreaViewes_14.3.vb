@@ -1,8 +1,8 @@
 Partial Module CreaViewes_14
 
     ''' <summary>
-    ''' Drops and recreates PN_HQ and PN_Loco over partitadoppia. Every error is suppressed, so the
-    ''' sub returns normally even when a view is left missing or stale.
+    ''' Drops and recreates PN_HQ and PN_Loco over partitadoppia. Errors from the DROP statements are
+    ''' suppressed; an error from either CREATE is raised to the caller.
     ''' </summary>
     Public Sub CreaQueryPn_Loco()
 
@@ -18,8 +18,8 @@ Partial Module CreaViewes_14
         cn.Execute(sql)
 
 
-        ' Must be created before PN_Loco, which queries it. If this CREATE fails silently, the
-        ' PN_Loco CREATE fails with it.
+        ' Must be created before PN_Loco, which queries it. If this CREATE fails, the error is
+        ' raised and PN_Loco is not created.
         sql = "create view [PN_HQ] as ( "
         sql = sql & vbCrLf & " Select"
         sql = sql & vbCrLf & " IdTransazione AS IdTransazione"
@@ -74,7 +74,7 @@ Partial Module CreaViewes_14
 
 
 
-        On Error Resume Next
+        On Error GoTo 0
         cn.Execute(sql)
 
         ' Same columns in the same order as PN_HQ. A change to one list needs the same change in
