@@ -90,7 +90,7 @@ Partial Module CreaViewes_14
         End If
         ' BilancioMix reads BilancioHq and BilancioLoco, so those two views must be created first.
         ' It takes the listed .3 codes, the B.I and E.I prefixes, and every group code that is
-        ' missing from either of the other two views.
+        ' missing from both of the other two views.
         If Not TrovaVIEW("BilancioMix") Then
             sql = "CREATE VIEW BilancioMix AS ("
 
@@ -119,8 +119,8 @@ Partial Module CreaViewes_14
             sql = sql & vbCrLf & " OR IDCodice ='B.III.2.d.II.3'"
             sql = sql & vbCrLf & " OR IDCodice ='C.II.5.I.3'"
             sql = sql & vbCrLf & " OR IDCodice ='C.II.5.II.3'))"
-            sql = sql & vbCrLf & " OR NOT Exists (select idcodice from BilancioHq where (idmacroconticoge between 2 and 3) and idcodice = GruppiCogeRiclCee.idcodice)"
-            sql = sql & vbCrLf & " OR NOT Exists (select idcodice from BilancioLoco where (idmacroconticoge between 2 and 3) and idcodice = GruppiCogeRiclCee.idcodice)"
+            sql = sql & vbCrLf & " OR (NOT Exists (select IdGruppi from BilancioHq where (Id between 2 and 3) and IdGruppi = GruppiCogeRiclCee.idcodice)"
+            sql = sql & vbCrLf & " AND NOT Exists (select IdGruppi from BilancioLoco where (Id between 2 and 3) and IdGruppi = GruppiCogeRiclCee.idcodice))"
             sql = sql & vbCrLf & "  )"
             cn.Execute(sql)
         End If
