@@ -16,7 +16,7 @@ Partial Module CreaViewes_14
         If IsNothing.IsNt(NumTr) = True Then Exit Sub
         If IsNothing.IsNt(NumSede) = True Then Exit Sub
 
-        UserPdMemory(Id_SedeGlobale, NumTr, NumTr, True)
+        UserPdMemory(NumSede, NumTr, NumTr, True)
 
         ' From here on, a failed statement jumps to L0. L0 logs the SQL text and resumes at the
         ' next line, so the rest of the series still runs.
