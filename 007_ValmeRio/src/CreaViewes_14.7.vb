@@ -217,6 +217,9 @@ Partial Module CreaViewes_14
         cn.Execute(sql)
 
 
+        sql = " DROP view [BilancioOng1]"
+        cn.Execute(sql)
+
         sql = " CREATE VIEW [BilancioOng1] AS "
         sql &= vbCrLf & " SELECT "
         ' TOP 100 PERCENT is what lets SQL Server accept the ORDER BY inside a view. A caller that
@@ -224,7 +227,7 @@ Partial Module CreaViewes_14
         sql &= vbCrLf & " TOP 100 PERCENT "
         ' Concatenating a Date converts it to text in the current culture's date format.
         ' DataInizio and DataFine are therefore string columns, fixed when the view is created.
-        ' Because this view is never dropped, they keep the year in which it was first created.
+        ' Because this view is dropped first, they take the year of the latest run.
         sql &= vbCrLf & "'" & Id_datadaDefinitiva & "' as DataInizio, "
         sql &= vbCrLf & "'" & Id_DataFineDef & "' as DataFine, "
         sql &= vbCrLf & " OrdineBilancio.ordine, "
@@ -255,10 +258,10 @@ Partial Module CreaViewes_14
         sql &= vbCrLf & " gruppicoge.Sottogruppi, "
         sql &= vbCrLf & " gruppicoge.Dettagli, "
         sql &= vbCrLf & " gruppicoge.BudgetItem "
-        ' A group is kept only when both the current total and the prior-year total are non-zero.
-        ' For example, Importo 500 with AnnoPrecedente 0 is left out. BilancioOng and
+        ' A group is kept when either the current total or the prior-year total is non-zero.
+        ' For example, Importo 500 with AnnoPrecedente 0 is kept. BilancioOng and
         ' BilancioEsporta have no such filter.
-        sql &= vbCrLf & " HAVING      (NOT (SUM(TmpBilancio.ParzialeEuroConto) = 0)) AND (NOT (SUM(TmpBilancio.AnnoPrecedente) = 0))"
+        sql &= vbCrLf & " HAVING      (NOT (SUM(TmpBilancio.ParzialeEuroConto) = 0)) OR (NOT (SUM(TmpBilancio.AnnoPrecedente) = 0))"
         sql &= vbCrLf & " ORDER BY "
         sql &= vbCrLf & " OrdineBilancio.IDMacro, "
         sql &= vbCrLf & " GruppiCogeRiclCee.IdCodice, "
@@ -888,9 +891,12 @@ Partial Module CreaViewes_14
         sql &= vbCrLf & " FROM  partitadoppia AS P "
         sql &= vbCrLf & "       INNER JOIN        conti ON P.IDConto = conti.IdConto "
         sql &= vbCrLf & "       INNER JOIN        contatti ON P.IDContatto = contatti.IdContatto"
-        ' This branch has no NOT EXISTS on line badges, unlike EstraiCostiBadge. A transaction
-        ' whose lines already carry a badge can therefore appear in both branches. The amount
+        ' This branch has the same NOT EXISTS on line badges as EstraiCostiBadge. A transaction
+        ' whose lines already carry a badge therefore appears only in the first branch. The amount
         ' column is still called costo or Costo, even though it sums IdMastro 1 accounts.
+        sql &= vbCrLf & " where not exists"
+        sql &= vbCrLf & " (select badge from Partitadoppia pp where pp.numerotransazione = p.numerotransazione and pp.idsede= p.idsede "
+        sql &= vbCrLf & " and not pp.badge  is null)"
         sql &= vbCrLf & " GROUP BY "
         sql &= vbCrLf & " P.idprogettorendiconto, "
         sql &= vbCrLf & " P.IdSedeCompetenza, "
