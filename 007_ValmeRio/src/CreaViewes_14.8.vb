@@ -139,7 +139,7 @@ L0:
         sql = sql & vbCrLf & "   And  Not EXISTS"
         sql = sql & vbCrLf & "                  (Select NumeroTransazione"
         sql = sql & vbCrLf & "                      FROM       Transfershq As T"
-        sql = sql & vbCrLf & "                      WHERE        (NumeroTransazione = P.NumeroTransazione+1) And (IdSede1 = P.IdSede))"
+        sql = sql & vbCrLf & "                      WHERE        (NumeroTransazione = P.NumeroTransazione) And (IdSede1 = P.IdSede))"
         sql = sql & vbCrLf & ")"
 
         cn.Execute(sql)
