@@ -57,7 +57,7 @@ Partial Friend Class Dettaglio_conti
         ' The accounts are refreshed before the budgets below are recomputed from them.
         AggiornaConti()
 
-        Cursor = Cursors.No
+        Cursor = Cursors.WaitCursor
         ' From here on, any failing statement is skipped and the form still closes.
         On Error Resume Next
 
@@ -94,7 +94,7 @@ Partial Friend Class Dettaglio_conti
 
         cn.Execute(sql)
         '
-        sql = sql & vbCrLf & "Update progettitermine Set TassoBudget = 1"
+        sql = "Update progettitermine Set TassoBudget = 1"
         sql = sql & vbCrLf & "WHERE (SELECT idvalutaReport FROM Progetti Where  Progetti.Id=progettitermine.Id) = 1001"
         sql = sql & vbCrLf & " And id = " & Id_Progetto
         cn.Execute(sql)
