@@ -342,9 +342,9 @@ Partial Friend Class Dettaglio_conti
 
     Private Sub AggiornaBLines()
 
-        ' Errors in every step below are skipped, so a failed update or delete does not stop the
-        ' later ones.
-        On Error Resume Next
+        ' An error in any step below stops the update, so a failed update or delete does not let
+        ' the later ones run.
+        On Error GoTo ErroreAggiornaBLines
 
 
         Me.Cursor = System.Windows.Forms.Cursors.AppStarting
@@ -439,6 +439,13 @@ Partial Friend Class Dettaglio_conti
             Resume Next
 
         End If
+
+        Exit Sub
+
+ErroreAggiornaBLines:
+        If rrcd1.State = ObjectStateEnum.adStateOpen Then rrcd1.Close()
+        Me.Cursor = System.Windows.Forms.Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
 
     End Sub
 
