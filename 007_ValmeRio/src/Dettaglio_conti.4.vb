@@ -310,8 +310,8 @@ Partial Friend Class Dettaglio_conti
 				rrcd1.MoveNext()
 				
 			Loop 
-			rrcd1.Close()
 		End If
+		rrcd1.Close()
 		
 		'Settori
 		
@@ -384,8 +384,8 @@ Partial Friend Class Dettaglio_conti
 				rrcd1.MoveNext()
 				
 			Loop 
-			rrcd1.Close()
 		End If
+		rrcd1.Close()
 		
 		Exit Sub
 ' Any failing statement is skipped and execution continues with the next one, so a failed query
