@@ -342,10 +342,10 @@ Avanti:
     Private Sub Salvataggio()
 
 
-        ' A chart-of-accounts group is required unless the number ends in ".0". This matches
+        ' A chart-of-accounts group is required unless the account code ends in ".0". This matches
         ' AggiornaConti, which also ignores codes ending ".0" when looking for unassigned
         ' accounts.
-        If IsNt(C_gruppocoge) And Strings.Right(Number.Text, 2) <> ".0" Then MsgBox(S_MancaPdC, MsgBoxStyle.Critical) : Errore = True : Exit Sub
+        If IsNt(C_gruppocoge) And Strings.Right(Category1.Text & "." & Number.Text, 2) <> ".0" Then MsgBox(S_MancaPdC, MsgBoxStyle.Critical) : Errore = True : Exit Sub
         If IsNt(C_Sede) Then MsgBox(S_MancaSede, MsgBoxStyle.Critical) : Errore = True : Exit Sub
         If IsNt(NumeroConto) Then MsgBox(S_NonCompleto, MsgBoxStyle.Critical) : Errore = True : Exit Sub
         If IsNt(Nomeconto.Text) Then MsgBox(S_NonCompleto, MsgBoxStyle.Critical) : Errore = True : Exit Sub
