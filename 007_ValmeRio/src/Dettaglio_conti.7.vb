@@ -14,7 +14,7 @@ Partial Friend Class Dettaglio_conti
         '
         On Error Resume Next
         '
-        If IsNt(DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("IdAutonumber").Value) Then Return
+        If IsNt(DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("IdAutonumber").Value) Then Me.Cursor = Cursors.Default : Return
         Id_temp_conti = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("IdAutonumber").Value
         '
         Dim rr As New ADODB.Recordset
@@ -77,11 +77,10 @@ Partial Friend Class Dettaglio_conti
         End If
         '
         On Error Resume Next
-        ' These three fields have no IsNt check. Under On Error Resume Next a failing assignment
-        ' is skipped and the box keeps its previous text.
-        UnMisura.Text = rr.Fields("UnMisura").Value
-        Quant.Text = rr.Fields("Quant").Value
-        Price.Text = rr.Fields("Price").Value
+        ' A null in one of these three fields clears its box instead of keeping the previous text.
+        UnMisura.Text = If(IsDBNull(rr.Fields("UnMisura").Value), "", rr.Fields("UnMisura").Value)
+        Quant.Text = If(IsDBNull(rr.Fields("Quant").Value), "", rr.Fields("Quant").Value)
+        Price.Text = If(IsDBNull(rr.Fields("Price").Value), "", rr.Fields("Price").Value)
 
         rr.Close()
         Me.Cursor = Cursors.Default
