@@ -209,6 +209,7 @@ L1:
             rrcd1.Fields("Revisions").Value = rrcd0.Fields("Revisions").Value
             rrcd1.Fields("FirstBudget").Value = rrcd0.Fields("FirstBudget").Value
             rrcd1.Update()
+            If rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
             rrcd1.Close()
 
             If Passi <> 1 Then
@@ -454,7 +455,7 @@ nextRecord:
             Passi = rrcd5.RecordCount
         End If
         If Passi = 1 Then
-            ProgressBar1.Value = 5000
+            ProgressBar1.Value = 50
         Else
             ProgressBar1.Value = ProgressBar1.Maximum / Passi
             Passi = ProgressBar1.Maximum / Passi
