@@ -22,13 +22,15 @@ Partial Friend Class Dialog
         ' statement, so one bad update does not stop the rest.
         On Error GoTo erroreUpdate
         Close_rrcd()
-        ' This deletes every dictionary row whose NomeTabella/budgetItem pair has more than one
-        ' non-null Italiano, and no copy is kept. The budgetItem subqueries below then find at
-        ' most one row per key.
+        ' For every NomeTabella/budgetItem pair with more than one non-null Italiano, this deletes
+        ' the extra dictionary rows and keeps the one with the lowest IdAutoNumber. The budgetItem
+        ' subqueries below then find at most one row per key.
         sql = "delete FROM  dizionario"
         sql = sql & " WHERE ((SELECT  COUNT(Italiano) AS Expr1"
         sql = sql & "        FROM  dizionario AS D"
         sql = sql & "       WHERE   (NomeTabella = Dizionario.nomeTabella) AND (budgetitem = Dizionario.budgetItem)) > 1)"
+        sql = sql & " AND (IdAutoNumber > (SELECT MIN(D2.IdAutoNumber) FROM dizionario AS D2"
+        sql = sql & "       WHERE   (D2.NomeTabella = Dizionario.nomeTabella) AND (D2.budgetitem = Dizionario.budgetItem)))"
         cn.Execute(sql)
         'Gruppo gruppicoge
         sql = " UPDATE GruppiCoge SET dettagli = (Select  Left(Francese,50) from Dizionario where Nometabella = 'GruppiCoge' and BudgetItem = GruppiCoge.budgetItem)"
