@@ -85,6 +85,7 @@ Partial Friend Class Dialog
 			Me.ProgressBar1.Value = pos
 			rrcd0.MoveNext()
 		Loop
+		rrcd0.Close()
 		i = 0
 		pos = 0
 	End Sub
@@ -151,6 +152,7 @@ Partial Friend Class Dialog
 			Me.ProgressBar1.Value = pos
 			rrcd0.MoveNext()
 		Loop
+		rrcd0.Close()
 		i = 0
 		pos = 0
 	End Sub
@@ -217,6 +219,7 @@ Partial Friend Class Dialog
 			Me.ProgressBar1.Value = pos
 			rrcd0.MoveNext()
 		Loop
+		rrcd0.Close()
 		i = 0
 		pos = 0
 	End Sub
