@@ -331,8 +331,14 @@ Fine:
         If Not rs.EOF Then
             ' Fields(1) is Campo because the SELECT lists Chiave first and Campo second. Swapping
             ' them in the query would write the text into the key column.
-            rs.Fields(1).Value = NewVal
-            rs.Update()
+            Try
+                rs.Fields(1).Value = NewVal
+                rs.Update()
+            Catch
+                If rs.EditMode <> EditModeEnum.adEditNone Then rs.CancelUpdate()
+                rs.Close()
+                Throw
+            End Try
         End If
         rs.Close()
         rs = Nothing
@@ -366,25 +372,31 @@ Fine:
         RIT = rrcd1
 
         sql = "select * from Dizionario where NomeTabella = 'AreeBilanci'"
+        Err.Clear()
         rrcd1.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
-        Do Until RIT.EOF
-            ' Overwrites id with the trimmed BudgetItem of the same row, e.g. " 12 " becomes "12".
-            ' Under Resume Next, a row whose update fails is skipped without notice.
-            RIT.Fields("id").Value = Trim(RIT.Fields("BudgetItem").Value)
-            RIT.Update()
-            RIT.MoveNext()
-        Loop
+        If Err.Number = 0 Then
+            Do Until RIT.EOF
+                ' Overwrites id with the trimmed BudgetItem of the same row, e.g. " 12 " becomes "12".
+                ' Under Resume Next, a row whose update fails is skipped without notice.
+                RIT.Fields("id").Value = Trim(RIT.Fields("BudgetItem").Value)
+                RIT.Update()
+                RIT.MoveNext()
+            Loop
+        End If
         RIT.Close()
 
         sql = "select * from Dizionario where NomeTabella = 'macroconticoge'"
+        Err.Clear()
         rrcd1.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
-        Do Until RIT.EOF
-            RIT.Fields("id").Value = Trim(RIT.Fields("BudgetItem").Value)
-            RIT.Update()
-            RIT.MoveNext()
-        Loop
+        If Err.Number = 0 Then
+            Do Until RIT.EOF
+                RIT.Fields("id").Value = Trim(RIT.Fields("BudgetItem").Value)
+                RIT.Update()
+                RIT.MoveNext()
+            Loop
+        End If
         RIT.Close()
 
         ' Clears only the local reference, so rrcd1 still refers to the same closed recordset for
