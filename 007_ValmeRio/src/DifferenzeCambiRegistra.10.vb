@@ -73,7 +73,11 @@ Partial Friend Class DifferenzeCambiRegistra
         ' pessimistic locking, so the two AddNew calls below can append rows to it.
         sql = "select * from PartitaDoppia where idtransazione =0"
         rrcd4.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+        Dim InTransazione As Boolean = False
         Dim Num As Double
+        ' A failure drops the pending entry, undoes the pair, closes rrcd4 and is passed on to the
+        ' caller.
+        On Error GoTo ErrLggDC
         ' Num receives the register number that both rows below share. That shared number is what
         ' ties the two sides of the double entry together.
         AggiornaProgressivoPrimaNotaserie(Num)
@@ -92,6 +96,8 @@ Partial Friend Class DifferenzeCambiRegistra
         End If
 
         'modo americano: 1 Euro in dollari - se diff positiva è minore di 0, riporta a deposito, deve uscire denaro
+        cn.BeginTrans()
+        InTransazione = True
         rrcd4.AddNew()
         rrcd4.Fields("IdValuta").Value = DataGrid1.Rows(C_rig).Cells("IdValuta").Value
         rrcd4.Fields("Spunta").Value = 0
@@ -194,10 +200,21 @@ Partial Friend Class DifferenzeCambiRegistra
             rrcd4.Fields("idcontatto").Value = 0
         End If
         rrcd4.Update()
+        cn.CommitTrans()
+        InTransazione = False
         ' The recordset is closed here, so the next call can open it again. ADO refuses to open a
         ' recordset that is already open.
         rrcd4.Close()
+        On Error GoTo 0
         P_AggiornaLoco(Num, Id_SedeGlobale)
+        Exit Sub
+ErrLggDC:
+        Dim NrErr As Integer = Err.Number
+        Dim DescErr As String = Err.Description
+        If rrcd4.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
+        If InTransazione Then cn.RollbackTrans()
+        rrcd4.Close()
+        Err.Raise(NrErr, , DescErr)
     End Sub
     ''' <summary>
     ''' Sets the labels for the client language. Any code other than EN, ES, PO or FR falls through
