@@ -17,10 +17,12 @@ Partial Friend Class DifferenzeCambiRegistra
 		If DataTransazione.Text <= LaDataDef() Then
 			DataTransazione.Text = ""
 			DataTransazione.Focus()
+			Exit Sub
 		End If
 		If IsNt(DataTransazione.Text) Then
 			DataTransazione.Text = ""
 			DataTransazione.Focus()
+			Exit Sub
 		End If
 		On Error Resume Next
 		iii = 0
