@@ -17,8 +17,8 @@ Partial Friend Class DifferenzeCambiRegistra
 			Exit Sub
 		End If
 
-		' Any error shows its message and carries on with the next statement, so one failed field
-		' does not stop the second entry.
+		' Any error shows its message, drops the pending entry, closes rrcd4 and is passed on
+		' to the caller.
 		On Error GoTo DiErr1
 		Call AggiornaProgressivoPrimaNota(iii)
 		DGANr_Record.Text = iii
@@ -197,7 +197,13 @@ Partial Friend Class DifferenzeCambiRegistra
 
 
 DiErr1: MsgBox(Err.Description)
-		Resume Next
+		Dim NrErr As Integer = Err.Number
+		Dim DescErr As String = Err.Description
+		If rrcd4.State <> ObjectStateEnum.adStateClosed Then
+			If rrcd4.EditMode <> EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
+			rrcd4.Close()
+		End If
+		Err.Raise(NrErr, , DescErr)
 
 	End Sub
 
@@ -230,7 +236,7 @@ DiErr1: MsgBox(Err.Description)
         If IsNt(DataTransazione.Text) Or Not IsDate(DataTransazione.Text) Then
             Errore = True
             MsgBox(S_WrongDate)
-            DataFine.Focus()
+            DataTransazione.Focus()
             Exit Sub
         End If
 
@@ -327,8 +333,8 @@ DiErr1: MsgBox(Err.Description)
                     Tasso = F_TassoInforEuroP(F_ValutaIso(C_Valuta), Month(CDate(DataTransazione.Text)), Year(CDate(DataTransazione.Text)))
                     ' Both the rate and the amount are scaled by 100000 before dividing. For
                     ' example, importo 1000 at rate 1.25 gives 100000000 / 125000 = 800.00.
-                    Tasso = Tasso * 100000
                     If IsNt(Tasso) Then Tasso = 1
+                    Tasso = Tasso * 100000
                     Euro = Math.Round((importo * 100000) / Tasso, 2)
                     ' If IsNt holds for the result, 0.01 is booked instead.
                     If IsNt(Euro) Then Euro = 0.01
@@ -337,6 +343,7 @@ DiErr1: MsgBox(Err.Description)
             End If
 
             ' This recordset is used only to append the new entries.
+            Err.Clear()
             Tbloutput1 = "select * from partitadoppia where idtransazione =0"
             rrcd4.Open(Tbloutput1, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
@@ -351,7 +358,7 @@ UltimoCliente:
             ProgressBar1.Value = PosizioneBarra
 
             ' Deleting the booked row keeps it from being booked again by a later run.
-            rrcd0.Delete()
+            If Err.Number = 0 Then rrcd0.Delete()
             rrcd0.MoveNext()
         Loop
 
