@@ -95,6 +95,7 @@ Errore:
         Else
             sql = sql & " Where  NOT " & NomeTabella & ".Curr  =0 "
         End If
+        sql = sql & " AND " & NomeTabella & ".Sel = 1 "
         ' The box shows 0.00 first, so it is not left with an old total when nothing is read.
         DGAsaldoProgetti.Text = FormatNumber(0, 2)
         With CNRs
@@ -104,7 +105,7 @@ Errore:
         End With
         If CNRs.EOF = False Then
             Dim OCampo As Double
-            OCampo = CNRs.Fields("saldo").Value
+            If Not IsDBNull(CNRs.Fields("saldo").Value) Then OCampo = CNRs.Fields("saldo").Value
             DGAsaldoProgetti.Text = FormatNumber(OCampo)
         End If
         CNRs.Close()
@@ -114,6 +115,7 @@ Errore:
 errore:
         MsgBox(Err.Description)
         SalvaInTxtComando(sql)
+        If Not CNRs Is Nothing AndAlso CNRs.State = ObjectStateEnum.adStateOpen Then CNRs.Close()
         Cursor = Cursors.Default
     End Sub
 
