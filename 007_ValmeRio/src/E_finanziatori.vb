@@ -63,6 +63,7 @@ Partial Friend Class E_finanziatori
 							rrcd1.Fields("Finanziatore").Value = Me.Finanziatore.Text
 							rrcd1.Fields("Type").Value = Me.Tipo.Text
                             rrcd1.Update()
+                            If Err.Number <> 0 Then Errore = True : MsgBox(Err.Description) : rrcd1.CancelUpdate()
 
                             rrcd1.Close()
 
@@ -75,13 +76,14 @@ Partial Friend Class E_finanziatori
 							rrcd1.Fields("Finanziatore").Value = Me.Finanziatore.Text
                             rrcd1.Fields("Type").Value = Me.Tipo.Text
                             rrcd1.Update()
+                            If Err.Number <> 0 Then Errore = True : MsgBox(Err.Description) : rrcd1.CancelUpdate()
 
                             rrcd1.Close()
                             GiveIdFinanziatore()
                         End If
 						' The insert/update choice above keys on Id_linea, so it is cleared once
 						' the row is written.
-						Id_linea = 0
+						If Not Errore Then Id_linea = 0
                         Ridimensiona()
                     End If
 
@@ -108,6 +110,7 @@ Partial Friend Class E_finanziatori
 			Exit Sub
 		End If
 
+		If DataGrid1.CurrentRow Is Nothing Then Exit Sub
 		' Row 1 can never be deleted. Column 0 holds idFinanziatore because Ridimensiona selects
 		' it first.
 		If DataGrid1.Item(0, DataGrid1.CurrentRow.Index).Value = 1 Then
@@ -118,6 +121,7 @@ Partial Friend Class E_finanziatori
 		If MsgBox(S_SicuroCancella(), MsgBoxStyle.Question + MsgBoxStyle.YesNo) <> MsgBoxResult.Yes Then Exit Sub
 
 
+		Dim Id_prec As Double = Id_linea
 		Id_linea = CDbl(DataGrid1.Item(0, DataGrid1.CurrentRow.Index).Value)
 		posizione_DataGrid1 = DataGrid1.CurrentRow.Index
 		If IsNt(Id_linea) Then Exit Sub
@@ -158,6 +162,7 @@ Partial Friend Class E_finanziatori
 			End If
 			' When a reference stopped the chain, its recordset is still open here.
 			If .State <> ObjectStateEnum.adStateClosed Then .Close()
+			Id_linea = Id_prec
             Ridimensiona()
 
             On Error Resume Next
@@ -353,6 +358,7 @@ fine:
 
 	Private Sub Azzera()
 		C_settore = 0
+		Id_linea = 0
 		Me.Finanziatore.Text = ""
 		Me.Tipo.Text = ""
 	End Sub
