@@ -204,7 +204,7 @@ Friend Class ElaboraBudgetFisso
             End With
         Next
         Dim NRecIniziale As Integer
-        NRecIniziale = RigaIniziale - 7
+        NRecIniziale = RigaIniziale - 6
         If IsNt(NRecIniziale) Then
             NRecIniziale = 2
         End If
@@ -255,7 +255,7 @@ Friend Class ElaboraBudgetFisso
                 If Absolute_Positione2 + Passi2 < ProgressBar2.Maximum Then Absolute_Positione2 += Passi2
                 ProgressBar2.Value = Absolute_Positione2
                 'aggiornamento informazioni
-                EseguiSqlCommTmp("delete from calcoloforfait where idprogetto = " & C_Progetto)
+                EseguiSqlCommTmp("delete from calcoloforfait where idconto = " & rrcd10.Fields("idconto").Value)
                 rrcd10.MoveNext()
             Loop
         End If
@@ -541,9 +541,9 @@ Friend Class ElaboraBudgetFisso
             ' QuotaForfait 0, together with the two zeroed registration fields, is what makes
             ' Ridimensiona list the note in DataGrid2.
             .Fields("quotaForfait").Value = 0
-            ' The amount equals ImportoForfait minus ImportoSpeso, because ImportoNote was already
-            ' subtracted when ImportoNoteDaEmmettere was computed; e.g. 500 + 200 = 700.
-            .Fields("eurodepositi").Value = rrcd10.Fields("ImportoNoteDaEmmettere").Value + rrcd10.Fields("ImportoNote").Value
+            ' The amount equals ImportoNoteDaEmmettere, from which ImportoNote was already
+            ' subtracted; e.g. 1000 - 300 - 200 = 500.
+            .Fields("eurodepositi").Value = rrcd10.Fields("ImportoNoteDaEmmettere").Value
             .Fields("EuroImponibile").Value = 0
             .Fields("descrizione").Value = "Addebito a progetto Quote Budget Fisse"
             .Fields("Seleziona").Value = -1
@@ -795,9 +795,11 @@ Friend Class ElaboraBudgetFisso
                 TblInput += " idconto = " & rrcd0.Fields("idconto").Value
                 rrcd1.Open(TblInput, cn_temp, adOpenKeyset, adLockPessimistic)
                 With rrcd1
-                    .MoveFirst()
-                    .Fields("ImportoNote").Value = rrcd1.Fields("ImportoNote").Value + rrcd0.Fields("NotaDaEmettere").Value
-                    .Update()
+                    If Not .EOF Then
+                        .MoveFirst()
+                        .Fields("ImportoNote").Value = rrcd1.Fields("ImportoNote").Value + rrcd0.Fields("NotaDaEmettere").Value
+                        .Update()
+                    End If
                     .Close()
                 End With
                 If Absolute_Positione + Passi < ProgressBar1.Maximum Then Absolute_Positione += Passi
