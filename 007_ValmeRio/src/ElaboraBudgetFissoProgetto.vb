@@ -350,10 +350,10 @@ Friend Class ElaboraBudgetFissoProgetto
         .Fields("numerotransazione").Value = 0
         .Fields("idsede").Value = 0
         .Fields("quotaForfait").Value = 0
-        ' ImportoNoteDaEmmettere was computed as ImportoForfait − ImportoSpeso − ImportoNote, so
-        ' this sum equals ImportoForfait − ImportoSpeso. With the figures above, the note is
-        ' written for 2,000.00.
-        .Fields("eurodepositi").Value = DataGrid1.Rows(C_rig).Cells("ImportoNoteDaEmmettere").Value + DataGrid1.Rows(C_rig).Cells("ImportoNote").Value
+        ' ImportoNoteDaEmmettere was computed as ImportoForfait − ImportoSpeso − ImportoNote. A
+        ' reused note keeps its own amount on top, so all outstanding notes together equal
+        ' ImportoForfait − ImportoSpeso. With the figures above, a new note is written for 1,500.00.
+        .Fields("eurodepositi").Value = DataGrid1.Rows(C_rig).Cells("ImportoNoteDaEmmettere").Value + If(IsDBNull(.Fields("eurodepositi").Value), 0, .Fields("eurodepositi").Value)
         .Fields("EuroImponibile").Value = 0
         .Fields("descrizione").Value = "Addebito a progetto Quote Budget Fisse"
         ' -1 is the VB value of True.
@@ -377,9 +377,9 @@ Friend Class ElaboraBudgetFissoProgetto
     If DCInterim.SelectedValue Is Nothing Then
       Exit Sub
     End If
-    If IsDate(DCInterim.Text) = True Then
-      If IsNt(DCInterim.Text) = True Then Exit Sub
-      DataFine = DCInterim.Text
+    If IsDate(DCInterim.GetItemText(DCInterim.SelectedItem)) = True Then
+      If IsNt(DCInterim.GetItemText(DCInterim.SelectedItem)) = True Then Exit Sub
+      DataFine = DCInterim.GetItemText(DCInterim.SelectedItem)
       If IsDate(DataFine) = False Then
         Valore_Data = DataFine
         FormatData(Valore_Data, Risultato_Data)
@@ -949,6 +949,7 @@ L0:
     If Asc(e.KeyChar) = 13 Or Asc(e.KeyChar) = 9 Then
       Id_Progetto = 0
       On Error Resume Next
+      Id_Progetto = DataCombo3.SelectedValue
       Ridimensiona()
       If IsNt(Id_Progetto) = False Then DCInterim.Focus()
     End If
@@ -956,7 +957,7 @@ L0:
 
   Private Sub DataGrid2_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataGrid2.DoubleClick
     If IsNt(DataGrid2.Rows.Count) = False And Command8.Enabled = True Then
-      Id_Riga = DataGrid2.Rows(C_rig).Cells("IdAutonumber").Value
+      Id_Riga = DataGrid2.CurrentRow.Cells("IdAutonumber").Value
       Command8.Focus()
     End If
   End Sub
