@@ -239,8 +239,10 @@ Friend Class ElaboraQuotaOng
                 If IsNothing.IsNt(DataFine.Text) Then GoTo EventExitSub
                 Valore_Data = DataFine.Text
                 FormatData(Valore_Data, Risultato_Data)
+                If Risultato_Data = False Then GoTo EventExitSub
                 DataFine.Text = Valore_Data
-                Dim sDate1 As Date = CDate(DataFine.Text)
+                If Not IsDate(DataInizio.Text) Then GoTo EventExitSub
+                Dim sDate1 As Date = CDate(DataInizio.Text)
 
                 Dim sDate2 As Date = CDate(DataFine.Text)
                 Dim iyears As Double = 0.0
@@ -451,9 +453,8 @@ L0:
 
         MyXl.Application.Visible = False
 
-        ' Day and month are not zero-padded, so day 1 of month 12 and day 11 of month 2 both give
-        ' "112" before the year.
-        Dato2 = StringaWorkBook & "QuoteOng" & Day(CDate(DataFine.Text)) & Month(CDate(DataFine.Text)) & Year(CDate(DataFine.Text)) & ".xlsx"
+        ' Day and month are zero-padded, so each end date gives its own file name.
+        Dato2 = StringaWorkBook & "QuoteOng" & Format(CDate(DataFine.Text), "ddMMyyyy") & ".xlsx"
         SalvaXls(Dato2)
 
         Exit Sub
