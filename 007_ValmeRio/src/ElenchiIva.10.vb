@@ -75,8 +75,8 @@ Partial Module ElenchiIva
     ''' DedCr is set, the previous period's credit is carried into Credito; otherwise Credito is 0.
     ''' </summary>
     Public Sub CreaViewLiquidazioneIva(ByVal DataInizio As Date, ByVal DataFine As Date, ByVal DedCr As Boolean)
-        ' Errors are skipped so the DROP statements can run when a view does not exist yet. This
-        ' also means a failing CREATE leaves the view missing without any error reaching the
+        ' Errors are skipped so the DROP statements can run when a view does not exist yet. Normal
+        ' error handling is restored before the CREATE statements, so a failing CREATE reaches the
         ' caller.
         On Error Resume Next
         sql = " DROP VIEW EstraiRiepilogoImportiIVA"
@@ -87,6 +87,7 @@ Partial Module ElenchiIva
         cn.Execute(sql)
         sql = "UPDATE  IvaTipoTrattamento SET Descrizione ='IVA - Iva Ded.Parziale' where Tipo =97"
         cn.Execute(sql)
+        On Error GoTo 0
         'CREA VIEW
         'elenco per liquidazioni iva
         sql = " CREATE VIEW EstraiRiepilogoImportiIVA as ("
