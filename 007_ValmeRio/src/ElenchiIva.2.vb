@@ -148,6 +148,7 @@ Partial Module ElenchiIva
                 rrcd1!Progressivo = Progressivo
                 rrcd1!NImponibileEuro = CaricaImponibile!ImponibileEuro
                 rrcd1!ArtNi = CaricaImponibile!Aliquota
+                rrcd1.Update()
                 .MoveNext()
             Loop
             .Close
@@ -189,6 +190,7 @@ Partial Module ElenchiIva
                 rrcd1!Progressivo = Progressivo
                 rrcd1!NImponibileEuro = CaricaImponibile!ImponibileEuro
                 rrcd1!ArtNi = CaricaImponibile!Aliquota
+                rrcd1.Update()
                 .MoveNext()
             Loop
             .Close
@@ -229,6 +231,7 @@ Partial Module ElenchiIva
                 rrcd1!Progressivo = Progressivo
                 rrcd1!Esente = CaricaImponibile!ImponibileEuro
                 rrcd1!ArtEs = CaricaImponibile!Aliquota
+                rrcd1.Update()
                 .MoveNext()
             Loop
             .Close
@@ -268,6 +271,7 @@ Partial Module ElenchiIva
                 rrcd1!Progressivo = Progressivo
                 rrcd1!Esente = CaricaImponibile!ImponibileEuro
                 rrcd1!ArtEs = CaricaImponibile!Aliquota
+                rrcd1.Update()
                 .MoveNext()
             Loop
             .Close
@@ -308,6 +312,7 @@ Partial Module ElenchiIva
                 rrcd1!Progressivo = Progressivo
                 rrcd1!Escluso = CaricaImponibile!ImponibileEuro
                 rrcd1!ArtFC = CaricaImponibile!Aliquota
+                rrcd1.Update()
                 .MoveNext()
             Loop
             .Close
@@ -349,6 +354,7 @@ Partial Module ElenchiIva
                 rrcd1!Progressivo = Progressivo
                 rrcd1!Escluso = CaricaImponibile!ImponibileEuro
                 rrcd1!ArtFC = CaricaImponibile!Aliquota
+                rrcd1.Update()
                 .MoveNext()
             Loop
             .Close
