@@ -47,7 +47,7 @@ Partial Module ElenchiIva
 
                 ' The first row by id that already holds a taxable amount at this rate is filled
                 ' in place. A new row is added when none matches or IsNt is false for its column.
-                If rrcd1.EOF Or Not IsNt(rrcd1.Fields("ivanondeducibile").Value) Then
+                If rrcd1.EOF OrElse Not IsNt(rrcd1.Fields("ivanondeducibile").Value) Then
                     rrcd1.AddNew()
 
                     ' Only added rows get page and group; reused rows keep their own.
@@ -65,6 +65,7 @@ Partial Module ElenchiIva
             .Close()
         End With
 RitornoErr:
+        If K.State <> 0 Then K.Close()
 
         Exit Sub
 
@@ -109,7 +110,7 @@ errato:
                 On Error GoTo errato
                 rrcd1.Open(Ssql, cn_temp, 3, 3)
 
-                If rrcd1.EOF Or Not IsNt(rrcd1.Fields("ivanondeducibile").Value) Then
+                If rrcd1.EOF OrElse Not IsNt(rrcd1.Fields("ivanondeducibile").Value) Then
                     rrcd1.AddNew()
 
                     rrcd1.Fields("Pagina").Value = Pagina
@@ -168,7 +169,7 @@ errato:
                 On Error GoTo errato
                 rrcd1.Open(Ssql, cn_temp, 3, 3)
 
-                If rrcd1.EOF Or Not IsNt(rrcd1.Fields("ivadeducibile").Value) Then
+                If rrcd1.EOF OrElse Not IsNt(rrcd1.Fields("ivadeducibile").Value) Then
                     rrcd1.AddNew()
 
                     rrcd1.Fields("Pagina").Value = Pagina
@@ -228,7 +229,7 @@ errato:
                 On Error GoTo errato
                 rrcd1.Open(Ssql, cn_temp, 3, 3)
 
-                If rrcd1.EOF Or Not IsNt(rrcd1.Fields("ivadeducibile").Value) Then
+                If rrcd1.EOF OrElse Not IsNt(rrcd1.Fields("ivadeducibile").Value) Then
                     rrcd1.AddNew()
 
                     rrcd1.Fields("Pagina").Value = Pagina
