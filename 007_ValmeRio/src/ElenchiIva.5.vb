@@ -4,6 +4,7 @@ Partial Module ElenchiIva
         ' Only the current row is read, so the first record of datiazienda supplies the company
         ' data.
         rcdB.Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+        Try
         With RTOR
             .R1 = "0"
             .R2 = "ECF"
@@ -22,7 +23,9 @@ Partial Module ElenchiIva
             .R25 = "A"
             .R26 = vbCrLf
         End With
-        rcdB.Close()
+        Finally
+            rcdB.Close()
+        End Try
         Dim k As String = "RTO"
         Call AggiungiElenco(k)
     End Sub
