@@ -27,9 +27,9 @@ Partial Module ElenchiIva
 
             .RC21 = ("CL002001")
 
-            ' When the tax code is NULL, RC22 is not assigned and keeps whatever it held before
-            ' this call.
+            ' When the tax code is NULL, RC22 is left blank at its current length.
             If IsDBNull(rrcd1.Fields("Codicefiscale").Value) Then
+                .RC22 = Space(Len(.RC22))
             Else
                 .RC22 = rrcd1.Fields("Codicefiscale").Value
             End If
@@ -143,8 +143,8 @@ Partial Module ElenchiIva
 
             rcdB.Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
-            ' When there are no other-year rows, none of the RC92 to RC132 fields or their CL
-            ' labels are assigned here.
+            ' When there are no other-year rows, the RC92 to RC132 fields are written as zero
+            ' with their CL labels.
             If Not rcdB.EOF Then
 
 
@@ -212,6 +212,20 @@ Partial Module ElenchiIva
 
                 .RC132 = CStr(0)
 
+            Else
+
+                .RC101 = ("CL008002")
+                .RC111 = ("CL009001")
+
+                .RC121 = ("CL010001")
+
+                .RC131 = ("CL011001")
+
+                .RC92 = CStr(0)
+                .RC102 = CStr(0)
+                .RC112 = CStr(0)
+                .RC122 = CStr(0)
+                .RC132 = CStr(0)
             End If
 
             rcdB.Close()
