@@ -11,7 +11,7 @@ Partial Module ElenchiIva
             .RC11 = "FR001001"
             .RC12 = CStr(Progressivo)
             .RC21 = "FR002001"
-            If Not IsDBNull(rrcd1.Fields("Codicefiscale").Value) Then .RC22 = rrcd1.Fields("Codicefiscale").Value
+            If Not IsDBNull(rrcd1.Fields("Codicefiscale").Value) Then .RC22 = rrcd1.Fields("Codicefiscale").Value Else .RC22 = ""
             ' PartitaIva is read without a null check, unlike Codicefiscale.
             .RC31 = "FR003001" : .RC32 = rrcd1.Fields("PartitaIva").Value
             Ssql = "select * FROM ElencoFornitoriIvaAnno where annofattura = " & Anno
@@ -99,6 +99,14 @@ Partial Module ElenchiIva
                     .RC142 = CStr(0)
                 End If
                 .RC122 = CStr(0) : .RC152 = CStr(0)
+            Else
+                .RC111 = "FR009001"
+                .RC121 = "FR010001"
+                .RC131 = "FR011001"
+                .RC141 = "FR012001"
+                .RC151 = "FR013001"
+                .RC102 = CStr(0) : .RC112 = CStr(0) : .RC122 = CStr(0) : .RC132 = CStr(0)
+                .RC142 = CStr(0) : .RC152 = CStr(0)
             End If
             rcdB.Close()
             ' Removes spaces and right-aligns the digits within the field's current length, so "12
