@@ -66,9 +66,9 @@ Partial Module ElenchiIva
         EseguiSqlComm("create view [TotaliFornitoriAnniPrecedenti] as (" + Ssql + ")")
 
         Ssql = "SELECT"
-        ' The sign here is Prelievi minus Depositi, the opposite of the other category views. For
-        ' example, Depositi 0 and Prelievi 50 give 50 here and -50 with the other formula.
-        Ssql = Ssql + " cast (SUM(EuroPrelievi  - EuroDepositi)  as money) AS TotaliImponibili, NumeroTransazione"
+        ' The sign here is Depositi minus Prelievi, the same as the other category views. For
+        ' example, Depositi 0 and Prelievi 50 give -50 here as with the other formula.
+        Ssql = Ssql + " cast (SUM(EuroDepositi - EuroPrelievi)  as money) AS TotaliImponibili, NumeroTransazione"
         Ssql = Ssql + " FROM "
         Ssql = Ssql + " partitadoppia INNER JOIN"
         Ssql = Ssql + " IvaTrattamento ON IvaTrattamento.IdAutoNumber = partitadoppia.TraIva INNER JOIN"
