@@ -233,10 +233,9 @@ Partial Module ElenchiIva
             sqL = sqL & vbCrLf & " AND PD.SezIva =" & SezIva & ""
         End If
 
-        ' UNION, not UNION ALL, drops rows that are identical in every column. The constant Intra
-        ' column keeps the two branches apart, so only duplicates within one branch collapse. Both
-        ' SELECT lists must keep the same column count and order.
-        sqL = sqL & vbCrLf & " UNION   "
+        ' UNION ALL keeps rows that are identical in every column. The constant Intra column tells
+        ' the two branches apart. Both SELECT lists must keep the same column count and order.
+        sqL = sqL & vbCrLf & " UNION ALL "
         sqL = sqL & vbCrLf & " SELECT   "
 
         '=========== NOME CONTO =================================
