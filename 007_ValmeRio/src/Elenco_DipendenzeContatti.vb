@@ -106,7 +106,7 @@ Friend Class Elenco_DipendenzeContatti
         sql = sql & vbCrLf & " ES1.Città AS Sede, "
 
         sql = sql & vbCrLf & " Contatti.nomesocietà, "
-        sql = sql & vbCrLf & " contattisedi.IdContatto as idContatto, "
+        sql = sql & vbCrLf & " Contatti.IdContatto as idContatto, "
         sql = sql & vbCrLf & " contattisedi.IDSede as idsede, "
         sql = sql & vbCrLf & " Contatti.Badge "
         sql = sql & vbCrLf & " FROM "
@@ -209,7 +209,7 @@ Friend Class Elenco_DipendenzeContatti
             DataGrid2.Columns(i).Visible = False
         Next i
 
-        DataGrid2.Columns(7).Width = 120
+        DataGrid2.Columns(6).Width = 120
 
 
         For i = 0 To DataGrid2.Columns.Count - 1
@@ -433,6 +433,7 @@ Friend Class Elenco_DipendenzeContatti
         With DataGrid2.Rows(DataGrid2.CurrentRow.Index())
 
             On Error Resume Next
+            C_Autonumber = 0
             C_Autonumber = .Cells.Item("IdAutonumber").Value
             C_Sede = .Cells.Item("idsede").Value
             C_Contatto = .Cells.Item("idContatto").Value
