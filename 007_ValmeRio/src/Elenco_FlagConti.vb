@@ -145,6 +145,10 @@ Friend Class Elenco_FlagConti
         StringaExportDataGrid2 = Command.CommandText
         Elenco.Clear() 'cancella quello che c'è nel datatable
         Elenco.Load(Command.ExecuteReader())
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description, MsgBoxStyle.Exclamation)
+            Err.Clear()
+        End If
         Command.Dispose()
         DataGrid2.InitializeLifetimeService()
         Dim BindingData2 As New BindingSource(Elenco, Nothing)
