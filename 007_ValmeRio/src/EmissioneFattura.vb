@@ -1127,7 +1127,10 @@ Errore:
         rrcd1.Open("Ordine", cn_temp, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         ' An order with no line that passes the joins leaves here. Nothing is written to Ordine or
         ' TotaliIva in that case.
-        If rrcd0.EOF Then Exit Sub
+        If rrcd0.EOF Then
+            Close_rrcd()
+            Exit Sub
+        End If
         Do Until rrcd0.EOF
             With rrcd1
                 .AddNew()
@@ -1259,7 +1262,7 @@ Errore:
         sql = "Select "
         ' This builds one totals row for each combination of position, VAT rate and treatment. The
         ' ORDER BY fixes the order in which the rows get their identity ids in TotaliIva.
-        sql = sql + vbCrLf & " Round(sum ((ImportoEuro * (100-scontoart))/100),2) as Imponibile, "
+        sql = sql + vbCrLf & " Round(sum (ImportoEuro),2) as Imponibile, "
         sql = sql + vbCrLf & " AliquotaIva, "
         sql = sql + vbCrLf & " Posizione,"
         sql = sql + vbCrLf & " Tipo, "
@@ -1450,6 +1453,7 @@ Err_Stm:
         sql = sql + vbCrLf & " ON OrdineIntestazione.idordine = OrdineDettaglio.idordine "
         sql = sql + vbCrLf & " ON IvaTrattamento.IdAutoNumber = OrdineDettaglio.TraIva"
         sql = sql + vbCrLf & " where "
+        Dim IdClienteFiltro = Id_Cliente
         ' 999999999 in Id_Cliente means no contact filter, so orders of every contact in the range
         ' are included.
         If Not (Id_Cliente = 999999999) Then
@@ -1590,10 +1594,12 @@ Err_Stm:
         sql = sql + vbCrLf & " ordinePiede "
         sql = sql + vbCrLf & " ON OrdineIntestazione.idordine = ordinePiede.idordine "
         sql = sql + vbCrLf & " where "
-        ' The footer filter takes Id_Cliente as it stands after the loop above, which reassigns it
-        ' for each line.
-        sql = sql + vbCrLf & " OrdineIntestazione.IdContatto = " & Id_Cliente
-        sql = sql & vbCrLf & " and "
+        ' The footer filter takes the contact chosen by the caller, saved before the loop above
+        ' reassigns Id_Cliente for each line.
+        If Not (IdClienteFiltro = 999999999) Then
+            sql = sql + vbCrLf & " OrdineIntestazione.IdContatto = " & IdClienteFiltro
+            sql = sql & vbCrLf & " and "
+        End If
         sql = sql + vbCrLf & " OrdineIntestazione.Dataordine between " & StringaData(Datainizio)
         sql = sql & vbCrLf & " and "
         sql = sql + StringaData(DataFine)
@@ -2189,7 +2195,10 @@ Err_Stm:
         rrcd1.Open("Fattura", cn_temp, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         ' An invoice with no positive-priced line in a known treatment leaves here, and the
         ' Fattura table stays empty.
-        If rrcd0.EOF Then Exit Sub
+        If rrcd0.EOF Then
+            Close_rrcd()
+            Exit Sub
+        End If
         Dim IdFattura As Double = rrcd2.Fields("IdFattura").Value
         Const Riga As Double = 1
         Do Until rrcd0.EOF
