@@ -159,9 +159,14 @@ L1:
         ricp = rrcd1
         sql = "select * from partitadoppia "
         sql = sql & vbCrLf & " where (datatransazione < " & MinoreStringaData(DCorrente) & ")"
-        ' No open-project test here, so project entries older than DCorrente go whatever their
-        ' extension date.
-        sql = sql & vbCrLf & " and (Idprogettorendiconto> 10000001)"
+        ' Project entries older than DCorrente go, unless the project's IdDateProroga reaches the
+        ' archive date.
+        sql = sql & vbCrLf & " and ((Idprogettorendiconto> 10000001)"
+        sql = sql & vbCrLf & " AND NOT EXISTS (SELECT id From progetti"
+        sql = sql & vbCrLf & " WHERE id = partitadoppia.idprogettorendiconto"
+        sql = sql & vbCrLf & " and  IdDateProroga  >=" & StringaData(DataArchivia)
+        sql = sql & vbCrLf & ")"
+        sql = sql & vbCrLf & ")"
 
         ricp.Open(sql, cn, 1, 2)
         Do While Not ricp.EOF
