@@ -11,8 +11,8 @@ Partial Module EsportaInArchivio1
     ''' </summary>
     Public Sub EsportaArchivio0()
         On Error GoTo ErrDb
-        ' This copy has no existence check against the archive, unlike every step below. Each run
-        ' inserts every FlagFatto row of the office database again.
+        ' Like every step below, this copy skips rows the archive already holds. A FlagFatto row
+        ' counts as archived when both of its columns match a row in the archive.
         sql = " INSERT INTO [" & NomeArchivio & "].[DBO].[FlagFatto]"
         sql = sql & vbCrLf & " ([Descrizione]"
         sql = sql & vbCrLf & " ,[SiNo])"
@@ -20,6 +20,13 @@ Partial Module EsportaInArchivio1
         sql = sql & vbCrLf & " [Descrizione]"
         sql = sql & vbCrLf & " ,[SiNo]"
         sql = sql & vbCrLf & " FROM [" & ApriDbSede.Nome_Db & "].dbo.FlagFatto"
+        sql = sql & vbCrLf & " where not exists(select"
+        sql = sql & vbCrLf & "   [Descrizione]"
+        sql = sql & vbCrLf & " from [" & NomeArchivio & "].[dbo].[FlagFatto]"
+        sql = sql & vbCrLf & " where [" & NomeArchivio & "].[dbo].[FlagFatto].[Descrizione]="
+        sql = sql & vbCrLf & " [" & ApriDbSede.Nome_Db & "].[dbo].[FlagFatto].[Descrizione]"
+        sql = sql & vbCrLf & " and [" & NomeArchivio & "].[dbo].[FlagFatto].[SiNo]="
+        sql = sql & vbCrLf & " [" & ApriDbSede.Nome_Db & "].[dbo].[FlagFatto].[SiNo])"
         ' A False result only raises ErrArchivia. The next table is still exported, so tables
         ' copied later in this routine can end up in the archive even if an earlier one failed.
         If F_EseguiSpExportArc(sql) = False Then ErrArchivia = True
