@@ -239,8 +239,8 @@ Partial Module EsportaInArchivio1
         sql = sql & vbCrLf & " from [" & NomeArchivio & "].[dbo].[partitadoppiaIntra]"
         sql = sql & vbCrLf & " where [" & NomeArchivio & "].[dbo].[partitadoppiaIntra].[IdTransazione]="
         sql = sql & vbCrLf & " [" & Nome_Db & "].[dbo].[partitadoppiaIntra].[IdTransazione]"
-        sql = sql & vbCrLf & " and [partitadoppiaIntra].[datatransazione] < " & ModuliUniversali.MinoreStringaData(DataArchivia)
         sql = sql & vbCrLf & " )"
+        sql = sql & vbCrLf & " and [" & Nome_Db & "].[dbo].[partitadoppiaIntra].[datatransazione] < " & ModuliUniversali.MinoreStringaData(DataArchivia)
         Accendi("partitadoppiaIntra")
         If Not F_EseguiSpExportArc(sql) Then
             ErrArchivia = True
