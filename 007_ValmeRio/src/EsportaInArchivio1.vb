@@ -14,13 +14,14 @@ Partial Module EsportaInArchivio1
     Private Function F_EseguiSpExportArc(ByRef Comando As String) As Boolean
         Dim k As Short
         Dim sSQL As String
+        Dim i As Integer
 
         k = 0
         F_EseguiSpExportArc = False
 
         ' The procedure may not exist yet, so a failing DROP is ignored.
         On Error Resume Next
-        sSQL = vbCrLf & " DROP PROCEDURE Sp_ExpTabella" & NomePc & vbCrLf
+        sSQL = vbCrLf & " DROP PROCEDURE [Sp_ExpTabella" & NomePc & "]" & vbCrLf
         cn_Synchro.Execute(sSQL)
         On Error GoTo Err_F_EseguiSpExportArc
 
@@ -40,7 +41,7 @@ Partial Module EsportaInArchivio1
         On Error GoTo sspexecute
 sspexecute:
         On Error GoTo Err_F_EseguiSpExportArc
-        cn_Synchro.Execute("Sp_ExpTabella" & NomePc)
+        cn_Synchro.Execute("[Sp_ExpTabella" & NomePc & "]")
 
 
         F_EseguiSpExportArc = True
@@ -51,7 +52,7 @@ sspexecute:
 uscita_F_EseguiSpExportArc:
 
         On Error Resume Next
-        sSQL = vbCrLf & " DROP PROCEDURE Sp_ExpTabella" & NomePc & vbCrLf
+        sSQL = vbCrLf & " DROP PROCEDURE [Sp_ExpTabella" & NomePc & "]" & vbCrLf
         cn_Synchro.Execute(sSQL)
         s1 = ""
         s2 = ""
@@ -106,7 +107,7 @@ Err_F_EseguiSpExportArc:
 
         On Error Resume Next
 
-        DataAr = DateSerial(AnnoIn, 1, 1)
+        DataAr = DateSerial(AnnoIn, 1, 31)
 
         DataDef = LaDataDef()
 
@@ -246,14 +247,13 @@ Err_F_EseguiSpExportArc:
                 sql = sql & vbCrLf & " and idsedecompetenza = " & i
                 sql = sql & vbCrLf & " set identity_insert  [" & NomeArchivio & "].[dbo].[partitadoppia] OFF"
 
-                ' Repeats the whole call, with s1 and s2 reset, until it returns True. There is no
-                ' limit on attempts.
-                Do
-                    Avvio_contabilita.Label0.Text = DataAr & " Sede " & i
-                    Avvio_contabilita.Label0.Refresh()
-                    s1 = ""
-                    s2 = ""
-                Loop Until F_EseguiSpExportArc(sql)
+                ' Runs the call with s1 and s2 reset; if it still returns False, ErrArchivia is
+                ' set so the caller stops.
+                Avvio_contabilita.Label0.Text = DataAr & " Sede " & i
+                Avvio_contabilita.Label0.Refresh()
+                s1 = ""
+                s2 = ""
+                If Not F_EseguiSpExportArc(sql) Then ErrArchivia = True
             Next i
 
             ' Day 0 of a month is the last day of the month before it, so this gives the end of
@@ -298,13 +298,11 @@ Err_F_EseguiSpExportArc:
 
             sql = sql & vbCrLf & " set identity_insert  [" & NomeArchivio & "].[dbo].[PartitaDoppiaRipartizioni] OFF"
 
-            Do
-            Loop Until F_EseguiSpExportArc(sql)
+            If Not F_EseguiSpExportArc(sql) Then ErrArchivia = True
 
         Next i
         ' Linked entries are copied for every date. NOT EXISTS on NumeroTransazione and IDSede
-        ' skips pairs already in the archive, so a rerun adds nothing twice. This runs once,
-        ' without the outer retry loop used above.
+        ' skips pairs already in the archive, so a rerun adds nothing twice. This runs once.
         sql = ""
 
         sql = sql & vbCrLf & "INSERT INTO [" & NomeArchivio & "].[dbo].[partitadoppiaCollegate] ("
@@ -334,11 +332,12 @@ Err_F_EseguiSpExportArc:
 
         sql = sql & vbCrLf & ")"
 
-        F_EseguiSpExportArc(sql)
+        If Not F_EseguiSpExportArc(sql) Then ErrArchivia = True
 
         Exit Sub
 Err_EsportaInArchivioPD:
         MsgBox(Err.Description)
+        ErrArchivia = True
         Resume Next
     End Sub
     ''' <summary>
