@@ -89,8 +89,8 @@ Partial Class EsportaInExcel
                     End If
                 Else
                     'data inizio minore di esercizio e data fine non nulla
-                    If Not IsNt(DataInizio.Text) And CDate(DataInizio.Text) < F_DataBilancio() And Not IsNt(DataFine.Text) Then
-                        ' When the start is before F_DataBilancio, an F_Economico account keeps
+                    If Not IsNt(DataInizio.Text) And CDate(DataInizio.Text) < F_DataEsercizio() And Not IsNt(DataFine.Text) Then
+                        ' When the start is before F_DataEsercizio, an F_Economico account keeps
                         ' the chosen start. Every other case opens at 1 January of the start's
                         ' year.
                         If IsNt(C_Conto) And IsNt(C_Fornitore) Then
@@ -155,7 +155,7 @@ Partial Class EsportaInExcel
                             End If
                         Else
                             'data inizio Minore di esercizio 
-                            If Not IsNt(DataInizio.Text) And CDate(DataInizio.Text) < F_DataBilancio() And IsNt(Me.DataFine.Text) Then
+                            If Not IsNt(DataInizio.Text) And CDate(DataInizio.Text) <= F_DataBilancio() And IsNt(Me.DataFine.Text) Then
                                 If IsNt(C_Conto) Then
                                     If Check2.CheckState = CheckState.Checked Then
                                         Stringa = Stringa + vbCrLf + " P.datatransazione "
