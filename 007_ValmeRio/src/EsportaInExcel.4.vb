@@ -363,14 +363,19 @@ Partial Friend Class EsportaInExcel
                     RaggruppamentoRicerca += "" & vbCrLf & " P.idcontatto "
                 End If
             End If
-            ' HAVING is appended to the group list text, so it lands after the last grouping key;
-            ' it must stay after every key has been added. A group is kept when either sum is
-            ' non-zero. For example, Euro 0 with Currency 5 is kept, while both at 0 is dropped.
+            ' When there are grouping keys, HAVING is appended to the group list text, so it lands
+            ' after the last grouping key; it must stay after every key has been added. With no
+            ' keys it is written straight into the query and no GROUP BY follows. A group is kept
+            ' when either sum is non-zero. For example, Euro 0 with Currency 5 is kept, while both
+            ' at 0 is dropped.
             If Check9.CheckState = System.Windows.Forms.CheckState.Checked Then
-
-                RaggruppamentoRicerca += "" & vbCrLf & " having not SUM(P.EuroDepositi - P.EuroPrelievi)  =0 "
-                RaggruppamentoRicerca += "" & vbCrLf & " or not SUM(P.ImportoDepositi - P.ImportoPrelievi) =0 "
-
+                If Len(RaggruppamentoRicerca) = lunghezza Then
+                    VariabiliComuni.sql += "" & vbCrLf & " having not SUM(P.EuroDepositi - P.EuroPrelievi)  =0 "
+                    VariabiliComuni.sql += "" & vbCrLf & " or not SUM(P.ImportoDepositi - P.ImportoPrelievi) =0 "
+                Else
+                    RaggruppamentoRicerca += "" & vbCrLf & " having not SUM(P.EuroDepositi - P.EuroPrelievi)  =0 "
+                    RaggruppamentoRicerca += "" & vbCrLf & " or not SUM(P.ImportoDepositi - P.ImportoPrelievi) =0 "
+                End If
             End If
             ' GROUP BY is written only when the group text passes the IsNothing.IsNt test.
             If Not IsNothing.IsNt(RaggruppamentoRicerca) Then
