@@ -420,7 +420,7 @@ Partial Friend Class EsportaInExcel
 
             End If
             StringaAgg = StringaAgg & vbCrLf & "  > "
-            StringaAgg = StringaAgg & MaggioreStringaData(CDate("01/01/" & Year(CDate(DataInizio.Text))))
+            StringaAgg = StringaAgg & StringaData(F_DataBilancio())
         ElseIf Not IsNothing.IsNt(DataInizio.Text) And IsNothing.IsNt(DataFine.Text) Then
             If InStr(1, F_Filtra(), "where") <> 0 Then
                 StringaAgg = StringaAgg & vbCrLf & " and "
@@ -605,6 +605,7 @@ Partial Friend Class EsportaInExcel
         ' The span before the start date is built only when an account, a group or a supplier is
         ' being filtered. Otherwise an empty string is returned.
         If IsNothing.IsNt(C_Conto) = True And IsNothing.IsNt(Id_gruppoMastro) = True And IsNothing.IsNt(C_Fornitore) = True Then Exit Function
+        If IsNothing.IsNt(DataInizio.Text) = True Then Exit Function
         If CDate(DataInizio.Text) = F_DataEsercizio() Then Exit Function
         If IsNothing.IsNt(DataInizio.Text) = False And CDate(DataInizio.Text) = F_DataEsercizio() Then Exit Function
         If IsNothing.IsNt(DataInizio.Text) = True And IsNothing.IsNt(DataFine.Text) = False Then Exit Function
