@@ -40,24 +40,23 @@ Passo3:
         If IsNothing.IsNt(Id_Progetto) = False Then sql &= vbCrLf & " and idprogettorendiconto = " & Id_Progetto
         EseguiSqlComm(sql)
         Exit Sub
-' After the message, execution returns to the label before the failing step, which runs its
-' statement again.
+' After the message, execution continues with the statement after the failing one.
 Uscita:
         MsgBox(Err.Number & " " & Err.Description)
         Err.Clear()
-        Resume Passo0
+        Resume Next
 Uscita1:
         MsgBox(Err.Number & " " & Err.Description)
         Err.Clear()
-        Resume Passo1
+        Resume Next
 Uscita2:
         MsgBox(Err.Number & " " & Err.Description)
         Err.Clear()
-        Resume Passo2
+        Resume Next
 Uscita3:
         MsgBox(Err.Number & " " & Err.Description)
         Err.Clear()
-        Resume Passo3
+        Resume Next
     End Sub
 
     ''' <summary>
@@ -168,9 +167,14 @@ Fine:
         rrcd1.Close()
         CloseExcel()
         Exit Sub
-' Any error skips the failing statement and the loop carries on.
+' Any error is shown, the recordset and the workbook are closed and the import stops.
 Errore:
-        Resume Next
+        MsgBox(Err.Number & " " & Err.Description)
+        If rrcd1.State = ObjectStateEnum.adStateOpen Then
+            If rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        CloseExcel()
     End Sub
 
 End Module
