@@ -108,9 +108,12 @@ Module EstrattiContiBis
         DataComodo = DateSerial(Year(DataFine), Month(DataFine), Day(DataFine) + 1)
 
         On Error Resume Next
-        ' The view is created only when missing, so the dates and account filter written into it
-        ' on the first call stay in force; later calls with other dates or another Id_Cliente
-        ' leave it unchanged.
+        ' CREATE VIEW fails if the view already exists, so it is dropped first; this lets every
+        ' run write its own dates and account filter into the view.
+        If VerificaEsisteTabella("EstrattoContoScadenzeClienti") Then
+            sql = " DROP VIEW [EstrattoContoScadenzeClienti]  "
+            cn.Execute(sql)
+        End If
         If Not VerificaEsisteTabella("EstrattoContoScadenzeClienti") Then
             sql = " CREATE VIEW [EstrattoContoScadenzeClienti] AS "
             sql = sql & vbCrLf & " SELECT "
