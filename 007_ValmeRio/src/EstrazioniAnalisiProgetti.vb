@@ -13,9 +13,9 @@ Module EstrazioniAnalisiProgetti
     ''' bookings of Anno when Anno passes the IsNt test.
     ''' </summary>
     Public Sub CaricaEstrazioneSpesoProgetti(Optional ByRef Anno As Integer = 0, Optional ByRef AnnoFine As Integer = 0)
-        ' Under Resume Next a failing statement is skipped and the next one runs. A DROP on a
-        ' table that does not exist therefore does not stop the CREATE, but any other failure in
-        ' the method, such as a text too long for its column, is also passed over without notice.
+        ' Resume Next covers only the DROP below, so a DROP on a table that does not exist does
+        ' not stop the CREATE. From the CREATE on, any other failure in the method, such as a
+        ' text too long for its column, reaches the caller.
         On Error Resume Next
         If IsNothing.IsNt(Anno) = False Then
             ' The doubled parentheses pass Anno as a value, so the callee cannot change the
@@ -31,6 +31,7 @@ Module EstrazioniAnalisiProgetti
         ' the schema below always applies.
         sql = " DROP Table [EstrazioneSpesoProgetti]  "
         Call EseguiSqlCommTmp(sql)
+        On Error GoTo 0
 
         sql = " CREATE Table [EstrazioneSpesoProgetti]  ("
         sql = sql & vbCrLf & " IdAutonumber int not null Identity(1,1), "
@@ -173,6 +174,7 @@ Module EstrazioniAnalisiProgetti
 
         sql = " DROP Table [EstrazioneSpesoEBudget] "
         Call EseguiSqlCommTmp(sql)
+        On Error GoTo 0
 
         sql = " CREATE Table [EstrazioneSpesoEBudget]  ("
         sql = sql & vbCrLf & " IdAutonumber int not null Identity(1,1), "
@@ -241,12 +243,12 @@ Module EstrazioniAnalisiProgetti
                 If IsNothing.IsNt(AnnoFine) = False Then
                     StampeBilanci1_14.EstrazioniParzialiProgetti(0)
 
-                    sql = sql & vbCrLf & " and (IdDateProroga) >  " & AnnoFine - 1
+                    sql = sql & vbCrLf & " and YEAR(IdDateProroga) >  " & AnnoFine - 1
                 Else
                     If IsNothing.IsNt(AnnoAncora) = False Then
                         StampeBilanci1_14.EstrazioniParzialiProgetti(0)
 
-                        sql = sql & vbCrLf & " and (IdDateProroga) >  " & AnnoAncora - 1
+                        sql = sql & vbCrLf & " and YEAR(IdDateProroga) >  " & AnnoAncora - 1
                     Else
                         StampeBilanci1_14.EstrazioniParzialiProgetti(0)
 
