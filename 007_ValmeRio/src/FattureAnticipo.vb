@@ -325,7 +325,7 @@ Friend Class FattureAnticipo
 		' The combo value is the AF account id, the same key CalcolaTotale filters on.
 		sql = sql + vbCrLf + " from  banca where IDContobancaAf > 0 and not IDContobancaAf is null"
 		sql = sql + vbCrLf + " ORDER BY  NomeBanca "
-		Call CaricaCB(DataCombo1, sql, "nomeconto", "idconto")
+		Call CaricaCB(DataCombo1, sql, "NomeBanca", "idconto")
 		On Error Resume Next
 		DataCombo1.Text = ""
 		
