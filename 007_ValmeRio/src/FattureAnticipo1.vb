@@ -44,7 +44,7 @@ Friend Class FattureAnticipo1
 		If IsNothing.IsNt(Id_ContoBanca) Then Exit Sub
            If IsNothing.IsNt(Data.Text) Then Exit Sub
            If IsNothing.IsNt(ImportoEmissione.Text) Then Exit Sub
-           If CDbl(ImportoEmissione.Text) < 0 Then Exit Sub
+           If Not IsNumeric(ImportoEmissione.Text) OrElse CDbl(ImportoEmissione.Text) < 0 Then Exit Sub
            If Not (IsDate(Data.Text)) Then Exit Sub
 		' The account may match any of the four account columns of banca, and the first
 		' matching row supplies the codes.
@@ -56,6 +56,10 @@ Friend Class FattureAnticipo1
 		
 		rrcd0.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 		
+		If rrcd0.EOF Then
+			rrcd0.Close()
+			Exit Sub
+		End If
 		'Trovo i dati della banca
 		On Error Resume Next 
            ' Bank codes are formatted with widths 5, 5 and 12 and fill "0" before they are stored
@@ -66,12 +70,12 @@ Friend Class FattureAnticipo1
 		rrcd0.Close()
            CodiceSia = F_CodSia()
 
-           ' The list number is taken before Emissione because every ClientiFattureAnticipate row
-           ' written there carries it, and the view below selects by it.
-           NumeroDistinta = F_NumeroDistAntF()
+           ' The list number is taken in Emissione once there are invoices to issue, because every
+           ' ClientiFattureAnticipate row written there carries it, and the view below selects by it.
 		
 		'OK EMESSO
            Call Emissione()
+           If QuanteRiba = 0 Then Exit Sub
 		'il giro successivo si esegue quando è stampata la distinta
 
            sql = " SELECT "
@@ -112,7 +116,7 @@ Friend Class FattureAnticipo1
            sql = sql & vbCrLf & " From "
            sql = sql & vbCrLf & " ClientiAnticipoFatture"
            sql = sql & vbCrLf & " WHERE     "
-           sql = sql & vbCrLf & " (emetti =1) "
+           sql = sql & vbCrLf & " (emetti =1) and DataPresentazione Is Null "
            sql = sql & vbCrLf & " order by "
            sql = sql & vbCrLf & " DataFattura,  "
            sql = sql & vbCrLf & " idfornitore  "
@@ -144,6 +148,7 @@ Friend Class FattureAnticipo1
 		' First number of this run.
 		NumeroRibaInizio = NumeroRiba + 1
            rrcd0.Close()
+           NumeroDistinta = F_NumeroDistAntF()
 		
 
 		rrcd2.Open("ClientiFattureAnticipate", cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
