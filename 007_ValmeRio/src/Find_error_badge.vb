@@ -258,14 +258,14 @@ Friend Class Find_error_badge
                             ' is not held open while the user decides.
                             rrcd0.Close()
 
+                            Dim a1 As Double = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("numerotransazione").Value
+                            Dim a2 As Double = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("idsede").Value
                             If MsgBox(S_Delete(), MsgBoxStyle.YesNo + MsgBoxStyle.Question) = MsgBoxResult.No Then
 
                                 Close_rrcd()
                                 Exit Sub
                             End If
                             On Error Resume Next
-                            Dim a1 As Double = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("numerotransazione").Value
-                            Dim a2 As Double = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("idsede").Value
 
                             ' The transaction number and site are read into locals first. The
                             ' delete then uses the row that was current when the key was pressed.
@@ -360,7 +360,7 @@ Friend Class Find_error_badge
         DataGrid1.Columns(0).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
 
         DataGrid1.Columns(1).Width = 100
-        DataGrid1.Columns(1).HeaderText = "Data"
+        DataGrid1.Columns(0).HeaderText = "Data"
         DataGrid1.Columns(1).HeaderText = "NumRegistrazione"
 
         DataGrid1.Columns(2).Visible = False
@@ -393,6 +393,7 @@ Friend Class Find_error_badge
     End Sub
 
     Private Sub Estrai()
+        On Error GoTo ErroreEstrai
 
         Cursor = Cursors.AppStarting
         ' The form is disabled while the query runs and loads, so the user cannot trigger a second
@@ -561,6 +562,15 @@ Friend Class Find_error_badge
         On Error Resume Next
         Enabled = True
         Ridimensiona()
+        Cursor = Cursors.Default
+        Exit Sub
+
+ErroreEstrai:
+        Resume RipristinaEstrai
+RipristinaEstrai:
+        On Error Resume Next
+        Cs_close(cs, Command)
+        Enabled = True
         Cursor = Cursors.Default
     End Sub
     Private Sub TraduciFormFind_error_Badge()
