@@ -266,7 +266,7 @@ Partial Module FlussiBilanci
         ' deve essere riferito alla predefinita dovendo tenere conto che è la somma delle buste se in buste o per pagamenti se in quella 
 
         sql = sql & vbCrLf & " and (   EXISTS"
-        sql = sql & vbCrLf & " (SELECT  numerotransazione FROM  Partitadoppia AS B "
+        sql = sql & vbCrLf & " (SELECT  numerotransazione FROM  " & NomeContabilità & " AS B "
         sql = sql & vbCrLf & "     WHERE"
         sql = sql & vbCrLf & "     B.NumeroTransazione =  P.NumeroTransazione"
         sql = sql & vbCrLf & "     and B.idsede =  P.idsede"
@@ -276,7 +276,7 @@ Partial Module FlussiBilanci
         'metto che almeno un movimento deve averere in conto banca
 
         sql = sql & vbCrLf & " and (   EXISTS"
-        sql = sql & vbCrLf & " (SELECT  numerotransazione FROM  Partitadoppia AS B "
+        sql = sql & vbCrLf & " (SELECT  numerotransazione FROM  " & NomeContabilità & " AS B "
         sql = sql & vbCrLf & "     INNER JOIN Conti C on C.idconto = B.idconto"
         sql = sql & vbCrLf & "     WHERE"
         sql = sql & vbCrLf & "     B.NumeroTransazione =  P.NumeroTransazione"
@@ -293,7 +293,7 @@ Partial Module FlussiBilanci
         ' A single line on an idmastro 1 or 4 account, or on one of the listed accounts, removes
         ' the whole transaction.
         sql = sql & vbCrLf & " and not ( EXISTS"
-        sql = sql & vbCrLf & " (SELECT  numerotransazione FROM  Partitadoppia AS B "
+        sql = sql & vbCrLf & " (SELECT  numerotransazione FROM  " & NomeContabilità & " AS B "
         sql = sql & vbCrLf & "           INNER JOIN Conti C on C.idconto = B.idconto"
         sql = sql & vbCrLf & "           WHERE"
         sql = sql & vbCrLf & "           (B.NumeroTransazione =  P.NumeroTransazione"
