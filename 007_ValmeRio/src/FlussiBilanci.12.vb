@@ -152,12 +152,12 @@ Partial Module FlussiBilanci
         sql = sql & vbCrLf & " ( P.DataTransazione BETWEEN " & StringaData(DataInizio) & " AND " & StringaData(DataFine) & " )"
         Select Case BitSede
             Case Vero
-                sql = sql & vbCrLf & " and ( P.IdSedeCompetenza =" & rrcd1.Fields("idsedecompetenza").Value & ")"
-                sql = sql & vbCrLf & " and ( P.IdSedeAmm =" & rrcd1.Fields("idsedeamm").Value & ")"
+                sql = sql & vbCrLf & CondizioneUguale("P.IdSedeCompetenza", rrcd1.Fields("idsedecompetenza").Value)
+                sql = sql & vbCrLf & CondizioneUguale("P.IdSedeAmm", rrcd1.Fields("idsedeamm").Value)
         End Select
         Select Case BitProject
             Case Vero
-                sql = sql & vbCrLf & " and ( P.idprogettorendiconto =" & rrcd1.Fields("idprogettorendiconto").Value & ")"
+                sql = sql & vbCrLf & CondizioneUguale("P.idprogettorendiconto", rrcd1.Fields("idprogettorendiconto").Value)
 
         End Select
 
@@ -266,6 +266,12 @@ Partial Module FlussiBilanci
 
 
         StringaQueryDettOneriTutti = sql
+    End Function
+    Private Function CondizioneUguale(ByVal Campo As String, ByVal Valore As Object) As String
+        If Valore Is Nothing OrElse IsDBNull(Valore) Then
+            Return " and ( " & Campo & " IS NULL)"
+        End If
+        Return " and ( " & Campo & " =" & Valore.ToString() & ")"
     End Function
     ''' <summary>
     ''' Totals for groups with idmacro 4 replaced by idmacro 1, using StringaAvere so the credit
