@@ -210,10 +210,10 @@ Partial Module FlussiBilanci
             sql = sql & vbCrLf & "  OR (B.idconto = " & F_ContoInvii() & ")"
         End If
         If Not IsNt(Id_contoDiffCambioP()) Then
-            sql = sql & vbCrLf & "  OR ( P.idconto = " & Id_contoDiffCambioP() & ")"
+            sql = sql & vbCrLf & "  OR ( B.idconto = " & Id_contoDiffCambioP() & ")"
         End If
         If Not IsNt(Id_contoDiffCambioA()) Then
-            sql = sql & vbCrLf & "  OR ( P.idconto = " & Id_contoDiffCambioA() & ")"
+            sql = sql & vbCrLf & "  OR ( B.idconto = " & Id_contoDiffCambioA() & ")"
         End If
         sql = sql & vbCrLf & "  OR (B.idconto = " & Id_ContoIntroiti() & "))"
         sql = sql & vbCrLf & " ))  "
