@@ -288,7 +288,7 @@ Partial Module FlussiBilanci
             sql = sql & vbCrLf & "  OR ( P.idconto = " & Id_contoDiffCambioA() & ")"
         End If
         sql = sql & vbCrLf & "  OR (B.idconto = " & Id_ContoIntroiti() & ")"
-        sql = sql & vbCrLf & "  ))  "
+        sql = sql & vbCrLf & "  )))  "
 
         sql = sql & vbCrLf & " and (   EXISTS"
         sql = sql & vbCrLf & " (SELECT  numerotransazione FROM  " & NomeContabilità & " AS B "
