@@ -207,6 +207,9 @@ Partial Module FlussiBilanci
         sql = sql & vbCrLf & " INNER JOIN  ElencoSedi AS ESC  ON Esc.idsede  =  P.idsedeCompetenza"
         sql = sql & vbCrLf & " INNER JOIN  ElencoSedi AS ESF  ON EsF.idSede  =  P.idsedeamm"
         sql = sql & vbCrLf & " INNER JOIN  conti AS C  ON C.idconto  =  P.idconto"
+        If IsNt(C_Coord) = False Then
+            sql = sql & vbCrLf & "        INNER JOIN  AreeGeografiche ON  P.IdSedeAmm = AreeGeografiche.IdSede"
+        End If
 
         sql = sql & vbCrLf & " WHERE     "
         sql = sql & vbCrLf & " ( P.DataTransazione BETWEEN "
