@@ -71,6 +71,10 @@ Partial Module FlussiBilanci
     ''' area and donor. Transactions with closing entries are excluded.
     ''' </summary>
     Public Function StringaQueryDettaglioOneriEuro(XDataInizio As Date, XDataFine As Date, xCurr As Boolean, XField As Boolean, XBitSede As Boolean, XBitProject As Boolean, X_sede As Double, X_Coord As Double, X_Progetto As Double, X_Donor As String) As String
+        C_sede = X_sede
+        C_Coord = X_Coord
+        C_Progetto = X_Progetto
+        C_Donor = X_Donor
         sql = " SELECT     "
         sql = sql & vbCrLf & " ESF.Città "                      'Sede amministrativa
         sql = sql & vbCrLf & ", PR.TitoloBreve "                  'Nome Progetto di Rendiconto
@@ -100,6 +104,9 @@ Partial Module FlussiBilanci
         sql = sql & vbCrLf & " INNER JOIN  ElencoSedi AS ESC  ON Esc.idsede  =  P.idsedeCompetenza"
         sql = sql & vbCrLf & " INNER JOIN  ElencoSedi AS ESF  ON EsF.idSede  =  P.idsedeamm"
         sql = sql & vbCrLf & " INNER JOIN  conti AS C  ON C.idconto  =  P.idconto"
+        If IsNt(C_sede) = True And IsNt(C_Coord) = False Then
+            sql = sql & vbCrLf & " LEFT JOIN  AreeGeografiche  ON P.IdSedeCompetenza =  AreeGeografiche.IdSede"
+        End If
         sql = sql & vbCrLf & " WHERE     "
         ' BETWEEN includes both end dates. StringaData supplies the literal form of each date.
         sql = sql & vbCrLf & " ( P.DataTransazione BETWEEN " & vbCrLf & "  " & StringaData(XDataInizio) 'approssimazione
@@ -228,7 +235,7 @@ Partial Module FlussiBilanci
         ' BitSede is the module field set by StringaFlow, not XBitSede. The coordination filter
         ' below refers to AreeGeografiche.IdSedePrincipale, which exists only when this join is
         ' added.
-        If BitSede = True Then
+        If BitSede = True Or (IsNt(X_sede) = True And IsNt(X_Coord) = False) Then
             sql = sql & vbCrLf & " LEFT JOIN  AreeGeografiche  ON P.IdSedeCompetenza =  AreeGeografiche.IdSede"
         End If
         sql = sql & vbCrLf & " WHERE     "
