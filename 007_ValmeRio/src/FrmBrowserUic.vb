@@ -38,15 +38,14 @@ Friend Class FrmBrowserUic
         objStreamReader = New System.IO.StreamReader(NomeFile)
         Stringa = objStreamReader.ReadLine
 
-        ' An error while splitting jumps to L1, which closes the reader and resumes after the
-        ' failing statement.
+        ' An error while splitting jumps to L1, which closes the files and leaves the routine.
         On Error GoTo L1
         Do While Not IsNt(Stringa)
-            Stringa = objStreamReader.ReadLine
             PosIniz = InStr(1, Stringa, Chr(10))
+            If PosIniz = 0 Then PosIniz = Len(Stringa) + 1
             sql = Mid(Stringa, 1, PosIniz - 1)
             objStreamWriter.WriteLine(sql)
-            Do While PosIniz <> Len(Stringa)
+            Do While PosIniz < Len(Stringa)
                 PosProx = PosIniz
                 PosIniz = InStr(PosProx + 1, Stringa, Chr(10))
                 'su ultimo record e/o ultimo campo
@@ -58,6 +57,7 @@ Friend Class FrmBrowserUic
                     Contatore = Contatore + 1
                 End If
             Loop
+            Stringa = objStreamReader.ReadLine
         Loop
 
         'chiude i files
@@ -160,7 +160,8 @@ Friend Class FrmBrowserUic
 
 L1:
         objStreamReader.Close()
-        Resume Next
+        objStreamWriter.Close()
+        Exit Sub
 
 
     End Sub
