@@ -37,6 +37,7 @@ Friend Class FrmBrowserUn
         On Error GoTo L0
         Do Until IsNothing.IsNt(TestoLetto)
             ' analizzo il testo
+            TestoLetto = TestoLetto & vbLf
             j = InStr(1, TestoLetto, vbLf)
             sql = Mid(TestoLetto, 1, j - 1)
             objStreamWriter.WriteLine(sql)
@@ -72,8 +73,9 @@ Friend Class FrmBrowserUn
         sql = sql & vbCrLf & " [Col006] varchar (255) NULL, " & vbCrLf
         sql = sql & vbCrLf & " [Col007] varchar (255) NULL"
         sql = sql & vbCrLf & " )"
-        ' Errors are skipped from here on, so if the table already exists the failed create is
-        ' ignored and the new rows are added to the existing table.
+        ' Errors are skipped from here on, except when opening the connection or the table, so if
+        ' the table already exists the failed create is ignored and the new rows are added to the
+        ' existing table.
         On Error Resume Next
         ' The writer must be closed before its file is opened again for reading.
         objStreamReader.Close()
@@ -81,7 +83,9 @@ Friend Class FrmBrowserUn
         On Error Resume Next
         ' The connection is closed first so that Open does not run on one that is already open.
         cn_temp.Close()
+        On Error GoTo 0
         cn_temp.Open(S_C_Temp, "")
+        On Error Resume Next
         cn_temp.Execute(sql)
 
         objStreamReader = New System.IO.StreamReader("C:\coge\cogedati\inforeuro.txt")
@@ -94,7 +98,9 @@ Friend Class FrmBrowserUn
         TestoLetto = objStreamReader.ReadLine()
 
         With rrcd1
+            On Error GoTo 0
             .Open("inforeuro", cn_temp, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+            On Error Resume Next
             Do Until IsNothing.IsNt(TestoLetto)
                 .AddNew()
                 ' analizzo il testo
