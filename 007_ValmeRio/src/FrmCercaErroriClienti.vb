@@ -51,7 +51,7 @@ Friend Class FrmCercaErroriClienti
         Ridimensiona()
     End Sub
     Private Sub Ridimensiona()
-        On Error Resume Next
+        On Error GoTo ErrRidimensiona
 
 
         TblInput3 = "SELECT  "
@@ -147,6 +147,13 @@ Friend Class FrmCercaErroriClienti
         DataGrid3.Rows(DataGrid3.FirstDisplayedScrollingRowIndex).Selected = False
         DataGrid3.Rows(0).Selected = False
         DataGrid3.Rows(PosDgv3).Selected = True
+        Exit Sub
+ErrRidimensiona:
+        Dim MsgErrore As String = Err.Description
+        On Error GoTo -1
+        On Error Resume Next
+        Cs_close(cs, Command03)
+        MsgBox(MsgErrore, MsgBoxStyle.Exclamation)
     End Sub
     Private Sub FrmCercaErroriClienti_FormClosed(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         Back_Form()
