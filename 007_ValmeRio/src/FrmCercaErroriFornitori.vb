@@ -81,7 +81,7 @@ Friend Class FrmCercaErroriFornitori
     ''' the scroll position and row saved by DataGrid3_Click.
     ''' </summary>
     Private Sub Ridimensiona()
-        On Error Resume Next
+        On Error GoTo ErroreRidimensiona
         TblInput3 = "SELECT  "
         TblInput3 = TblInput3 & " FornitoriDebiti.idFornitore, "
         TblInput3 = TblInput3 & " contatti.NomeSocietà, "
@@ -93,11 +93,11 @@ Friend Class FrmCercaErroriFornitori
         TblInput3 = TblInput3 & " FROM  FornitoriDebiti   "
         TblInput3 = TblInput3 & " inner join contatti"
         TblInput3 = TblInput3 & " ON contatti.IdContatto = FornitoriDebiti.IDFornitore"
-        TblInput3 = TblInput3 & " left join FornitoriPagamenti"
+        TblInput3 = TblInput3 & " left join (SELECT IdDebito, SUM(ImportoPagamento) AS ImportoPagamento, SUM(ImportoPagato) AS ImportoPagato FROM FornitoriPagamenti GROUP BY IdDebito) AS FornitoriPagamenti"
         TblInput3 = TblInput3 & " on FornitoriDebiti.IdDebito = FornitoriPagamenti.IdDebito"
 
-        If IsNumeric(DataCombo1.Text) = True And IsNt(DataCombo1.Text) = False Then
-            TblInput3 = TblInput3 & " where contatti.IdTipoAnagrafica =" & DataCombo1.Text
+        If IsNumeric(DataCombo1.SelectedValue) = True AndAlso IsNt(DataCombo1.SelectedValue) = False Then
+            TblInput3 = TblInput3 & " where contatti.IdTipoAnagrafica =" & DataCombo1.SelectedValue
         End If
 
 
@@ -211,6 +211,11 @@ e:
         DataGrid3.Rows.Item(0).Selected = False
 
         DataGrid3.Rows.Item(PosDgv3).Selected = True
+        Exit Sub
+ErroreRidimensiona:
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation)
+        On Error Resume Next
+        Cs_close(cs, Command03)
     End Sub
 
     Private Sub FrmCercaErroriFornitori_FormClosed(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
