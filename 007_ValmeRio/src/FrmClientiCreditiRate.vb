@@ -114,6 +114,8 @@ Friend Class FrmClientiCreditiRate
 		C_Debito = 0
 		C_Rata = 0
 		C_Riga = 0
+		DcDebito.Text = ""
+		DcPn.Text = ""
 		Calcola_Saldi()
 
 	End Sub
@@ -919,6 +921,7 @@ Errore:
 			ControllaVirgola(ImportoConVirgola)
 			ImportoPagato.Text = FormatNumber(ImportoConVirgola, 2)
 			Call Salvataggio()
+			Ridimensiona()
 			Call Calcola_Saldi()
 			On Error Resume Next
 		End If
