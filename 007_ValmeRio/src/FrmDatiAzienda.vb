@@ -34,12 +34,13 @@ Friend Class FrmDatiAzienda
         End If
     End Sub
     ''' <summary>
-    ''' Saves the record, then closes the form, while Command4 closes without saving. Close runs
-    ''' even when Salvataggio sets Errore.
+    ''' Saves the record, then closes the form, while Command4 closes without saving. The form
+    ''' stays open when Salvataggio sets Errore.
     ''' </summary>
     Private Sub CmdCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CmdCancel.Click
+        Errore = False
         Call Salvataggio()
-        Me.Close()
+        If Not Errore Then Me.Close()
 
     End Sub
     Private Sub Codice_fiscale_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Codice_fiscale.Enter
