@@ -72,9 +72,9 @@ Friend Class FrmFornitoriDebitiScadenzeInserimento
             Rata_Pagato = Importo_Adesso + 0
             ResiduoPagato.Text = FormatNumber(Totale_Pagamento - rrcd23.Fields("Totale_Registrato").Value, 2)
             If IsNt(DataGrid2.Rows.Count) = False And IsNt(DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("Saldo").Value) = False Then
-                ' If the selected row's Saldo is not above the registered sum, the Saldo is
-                ' proposed. Otherwise the residual of the transaction is proposed.
-                If DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("Saldo").Value < rrcd23.Fields("Totale_Registrato").Value Or DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("Saldo").Value = rrcd23.Fields("Totale_Registrato").Value Then
+                ' If the selected row's Saldo is not above the residual of the transaction, the
+                ' Saldo is proposed. Otherwise the residual of the transaction is proposed.
+                If DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("Saldo").Value < Totale_Pagamento - rrcd23.Fields("Totale_Registrato").Value Or DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("Saldo").Value = Totale_Pagamento - rrcd23.Fields("Totale_Registrato").Value Then
                     ImportoRataPagato.Text = FormatNumber(DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("Saldo").Value, 2)
                 Else
                     ImportoRataPagato.Text = FormatNumber(Totale_Pagamento - rrcd23.Fields("Totale_Registrato").Value, 2)
@@ -153,6 +153,12 @@ Friend Class FrmFornitoriDebitiScadenzeInserimento
             rrcd1.Fields("ImportoPagato").Value = FormatNumber(ImportoRataPagato.Text, 2, TriState.False)
             rrcd1.Fields("idtransazione").Value = C_transazione
             rrcd1.Update()
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description)
+                rrcd1.CancelUpdate()
+                rrcd1.Close()
+                Exit Sub
+            End If
             rrcd1.Close()
             On Error Resume Next
             If IsNt(Id_Debito) = True Then
@@ -644,8 +650,8 @@ Salta:
     ''' closes.
     ''' </summary>
     Private Sub Registra_Prossimo()
+        If rrcd8.EOF = False Then rrcd8.MoveNext()
         If rrcd8.EOF = False Then
-            rrcd8.MoveNext()
             Totale_Pagamento = 0
             Totale_Registrato = 0
             Rata_Pagato = 0
