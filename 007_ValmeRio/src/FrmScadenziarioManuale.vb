@@ -102,7 +102,7 @@ Friend Class FrmScadenziarioManuale
         ' RECUPERO L'IMPORTO PER COME VA INSERITO NELLE SCADENZE
         Importo = DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("Saldo").Value
 
-        If IsNt(TotaleScadCliente.Text) = False Then
+        If IsNt(DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells(8).Value) = False Then
             ' Option1 decides which form Command1 opens. Checked means the customer form,
             ' unchecked the supplier form.
             Option1.Checked = True
@@ -169,6 +169,7 @@ Friend Class FrmScadenziarioManuale
         StringaExportDataGrid2 = Command02.CommandText
         primanota.Clear()
         primanota.Load(Command02.ExecuteReader())
+        If Err.Number <> 0 Then MsgBox(Err.Description)
         Command02.Dispose()
 
         DataGrid2.InitializeLifetimeService()
