@@ -240,6 +240,12 @@ Friend Class FrmScadenziarioManualeCliente
 
         End If
 
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            rrcd1.CancelUpdate()
+            rrcd1.Close()
+            Exit Sub
+        End If
         rrcd1.Close()
 
         On Error Resume Next
@@ -704,6 +710,10 @@ Friend Class FrmScadenziarioManualeCliente
     Private Sub FrmScadenziarioManualeCliente_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
         TraduciFormFrmScadenziarioManualeCliente()
         On Error Resume Next
+        ' Every query in this form is built on NomeTabella and NomeTabellaTotali; both name the
+        ' same table.
+        NomeTabella = "clientiincassi"
+        NomeTabellaTotali = "clientiincassi"
 
         sql = "delete from  " & NomeTabella
         sql = sql & vbCrLf & " where (idTransazione = " & Id_Transizione
@@ -718,10 +728,6 @@ Friend Class FrmScadenziarioManualeCliente
         Rata_Precedente = 0
         Importo_Adesso = 0
         Importo_Residuo = 0
-        ' Every query in this form is built on NomeTabella and NomeTabellaTotali; both name the
-        ' same table.
-        NomeTabella = "clientiincassi"
-        NomeTabellaTotali = "clientiincassi"
         Visualizza_movimento()
     End Sub
 
@@ -806,8 +812,8 @@ Friend Class FrmScadenziarioManualeCliente
             Exit Sub
         End If
         On Error Resume Next
-        ' C_Pagamento holds the row id while Calcola_totali runs just below. Further down it is
-        ' replaced by IDPagamento when that cell has a value.
+        ' C_Pagamento holds the row id while Calcola_totali runs just below, and keeps it for
+        ' Salvataggio.
         C_Pagamento = DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("id").Value
         Calcola_totali()
         If IsNothing.isNT(ResiduoPagato.Text) = True Then
@@ -831,7 +837,7 @@ Friend Class FrmScadenziarioManualeCliente
             C_Debito = 0
         End If
         If IsNothing.isNT(DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("IDPagamento").Value) = False Then
-            C_Pagamento = DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("IDPagamento").Value
+            C_Pagamento = DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("id").Value
         End If
 
         If IsNothing.isNT(DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("iddata").Value) = False Then
