@@ -633,6 +633,9 @@ Friend Class FrmScadenziarioManualeFornitore
 		TraduciFormFrmScadenziarioManualeFornitore()
 		On Error Resume Next
 		
+		' Every query on this form is built from these two table names.
+		NomeTabella = "fornitoripagamenti"
+		NomeTabellaTotali = "fornitoridebiti"
 		sql = "delete from  " & NomeTabella
         sql &= ControlChars.CrLf & " where (idTransazione = " & Id_Transizione
         sql &= ControlChars.CrLf & " and  IdDebito = 0)"
@@ -645,10 +648,6 @@ Friend Class FrmScadenziarioManualeFornitore
 		Rata_Precedente = 0
 		Importo_Adesso = 0
 		Importo_Residuo = 0
-		
-		' Every query on this form is built from these two table names.
-		NomeTabella = "fornitoripagamenti"
-		NomeTabellaTotali = "fornitoridebiti"
 		
 		Visualizza_movimento()
 
@@ -965,7 +964,7 @@ Friend Class FrmScadenziarioManualeFornitore
                 C_Debito = 0
             End If
 			
-            If Not IsNothing.IsNt(DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("IDPagamento").Value) Then
+            If IsNothing.IsNt(C_Pagamento) Then
                 C_Pagamento = DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("IDPagamento").Value
             End If
 			
