@@ -36,9 +36,12 @@ Partial Friend Class Frm_ZoneGeo
 
         TraduciFormFrm_ZoneGeo()
 
-        On Error Resume Next
-
-        Call Ridimensiona()
+        Try
+            Call Ridimensiona()
+        Catch ex As Exception
+            MessageBox.Show(ex.Message)
+            Call Cs_close(cs, Command)
+        End Try
     End Sub
     Private Sub Frm_ZoneGeo_FormClosed(ByVal eventSender As Object, ByVal eventArgs As FormClosedEventArgs) Handles MyBase.FormClosed
         On Error Resume Next
