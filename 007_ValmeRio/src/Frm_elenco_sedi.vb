@@ -106,14 +106,14 @@ ProssimaValuta:
 					ValutaNuova = Trim(ValutaNuova)
                        If IsNt(ValutaNuova) Then
                            rrcd23.Close()
-                           Exit Sub
+                           GoTo FineValute
                        End If
 
 					' LCase makes the match case-insensitive, so any code starting with EUR
 					' counts as covered by the 1001 row.
 					If LCase(ValutaNuova) Like "eur*" Then
                            rrcd23.Close()
-                           Exit Sub
+                           GoTo FineValute
                        End If
 
 					rrcd23.Close()
@@ -122,7 +122,7 @@ ProssimaValuta:
                        TblInput = "Select * From Valute where descrizione like '" & Replace(Trim(ValutaNuova), "'", "''") & "'"
                        rrcd24.Open(TblInput, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
                        If Not rrcd24.EOF Then
-
+                           rrcd24.Close()
                        Else
 
                            rrcd24.AddNew()
@@ -157,6 +157,7 @@ ProssimaValuta:
                End If
            End If
 
+FineValute:
            ' Unchecked removes the office from ElencoSediDipendenze. The second delete uses
            ' Id_sede, which on an edit is the same office as C_IdSede.
            If CheckField.CheckState = System.Windows.Forms.CheckState.Unchecked Then
@@ -283,6 +284,8 @@ L2:         MsgBox(Err.Description)
                        C_Area = rrcd1.Fields("idareageo").Value
                        C_Area = C_Area + 1
                    End If
+               Else
+                   C_Area = rrcd1.Fields("idareageo").Value
                End If
                rrcd1.Close()
            End If
@@ -676,7 +679,7 @@ L1:         MsgBox(Err.Description)
            sql = sql & vbCrLf & " LEFT OUTER JOIN Stati AS ST ON COO.idstatoCoordinamento = St.IdStato "
            sql = sql & vbCrLf & " LEFT OUTER JOIN Stati AS ST1 ON St1.IdStato = ES.IdStato "
            If Not IsNt(Id_sede) Then
-               sql = sql & vbCrLf & " WHERE COO.IdSedePrincipale= (SELECT IdSedePrincipale"
+               sql = sql & vbCrLf & " WHERE COO.IdSedePrincipale IN (SELECT IdSedePrincipale"
                sql = sql & vbCrLf & "                              FROM AreeGeografiche AC "
                sql = sql & vbCrLf & "                              Where AC.idsede=" & Id_sede & ")"
                sql = sql & vbCrLf & "                              or idstatosede = (SELECT IdStato from elencosedi where idSede =" & Id_sede & ")"
