@@ -40,10 +40,12 @@ Friend Class Frm_funzione
 
     Private Sub Frm_funzione_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
         TraduciFormFrm_funzione()
-        ' An error inside Ridimensiona resumes after the call, so a failed query leaves the grid
-        ' empty with no message.
-        On Error Resume Next
-        Me.Ridimensiona()
+        ' An error inside Ridimensiona is shown to the user, and the grid stays empty.
+        Try
+            Me.Ridimensiona()
+        Catch ex As Exception
+            MsgBox(ex.Message)
+        End Try
     End Sub
     Private Sub Ridimensiona()
 
@@ -119,6 +121,7 @@ Friend Class Frm_funzione
 
             ' A nonblank id updates that row, otherwise a new row is added. The double click sets
             ' the id, and saving or deleting resets it to 0.
+            Try
             If IsNt(C_funzione) = False Then
                 TblInput = "select * from funzione where idfunzione = " & C_funzione
                 rrcd1.Open(TblInput, Cn, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockPessimistic)
@@ -141,6 +144,9 @@ Friend Class Frm_funzione
 
                 .Close()
             End With
+            Finally
+                If rrcd1.State = ADODB.ObjectStateEnum.adStateOpen Then rrcd1.Close()
+            End Try
 
             Me.Text1.Text = ""
 
