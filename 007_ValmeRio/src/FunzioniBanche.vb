@@ -260,7 +260,7 @@ errore:
             If Len(P_Iban) <> 29 Then GoTo errore
             P_Cin = Mid(P_Iban, 3, 2)
             P_Cab = Mid(P_Iban, 13, 5)
-            P_CCorr = Mid(P_Iban, 17, 10)
+            P_CCorr = Mid(P_Iban, 18, 10)
         End If
         If Left(P_Iban, 2) = "CR" Then
             '  COSTA RICA
@@ -648,7 +648,7 @@ errore:
             If Len(P_Iban) <> 20 Then GoTo errore
             P_Cin = Mid(P_Iban, 3, 2)
             P_Abi = Mid(P_Iban, 5, 5)
-            P_CCorr = Mid(P_Iban, 8, 13)
+            P_CCorr = Mid(P_Iban, 10, 11)
         End If
         If Left(P_Iban, 2) = "LU" Then
             ' LUSSEMBURGO
@@ -706,7 +706,7 @@ errore:
             P_Cin = Mid(P_Iban, 3, 2)
             P_Abi = Mid(P_Iban, 5, 5)
             P_Cab = Mid(P_Iban, 10, 5)
-            P_CCorr = Mid(P_Iban, 26, 2)
+            P_CCorr = Mid(P_Iban, 15, 11)
         End If
 
         If Left(P_Iban, 2) = "MD" Then
