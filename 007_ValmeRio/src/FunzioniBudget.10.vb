@@ -20,17 +20,22 @@ Partial Module FunzioniBudget
 
         CaricaDateReport(C_Progetto)
 
+        Err.Clear()
         If IsLd("Gestione_BudgetTabUn") Then
 
         ElseIf IsLd("Gestione_BudgetReportAndSAL") Then
 
-            ' A non-numeric revision makes CShort fail, and under Resume Next N_revisione then
-            ' keeps its previous value. The first matching form wins, and Gestione_BudgetTabUn
+            ' A non-numeric revision makes CShort fail; the error is shown and no view is
+            ' built. The first matching form wins, and Gestione_BudgetTabUn
             ' leaves N_revisione unchanged.
             N_revisione = CShort(Gestione_BudgetReportAndSAL.Revisions.Text)
         ElseIf IsLd("Gestione_BudgetReportAndSALExtra") Then
             N_revisione = CShort(Gestione_BudgetReportAndSALExtra.Revisions.Text)
 
+        End If
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Sub
         End If
 
         ' When no project is set, the views are built for 10000001, and Id_Progetto is set back to
