@@ -150,8 +150,8 @@ Partial Module FunzioniBudget
         sql = sql & vbCrLf & " (cast(sum(DareRendiconto-AvereRendiconto)  AS decimal(18, 2))) as PagatoLoco"
         sql = sql & StringaAltriLoco(DataInizio, DataFine)
         On Error GoTo L0
-        On Error Resume Next
         cn.Execute(sql)
+        On Error Resume Next
         ' Exit Sub keeps the normal path from falling into the error handler.
         Exit Sub
 
