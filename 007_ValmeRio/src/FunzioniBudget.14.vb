@@ -1385,7 +1385,7 @@ Partial Module FunzioniBudget
         End If
         sql += vbCrLf & "   and exists "
         sql += vbCrLf & "   ("
-        sql += vbCrLf & "    select B.idcontatto from  " & NomeContabilità & "  AS B inner join contatti on contatti.idcontatto=P.idcontatto   "
+        sql += vbCrLf & "    select B.idcontatto from  " & NomeContabilità & "  AS B inner join contatti on contatti.idcontatto=B.idcontatto   "
         sql += vbCrLf & "   where B.numerotransazione =PartitaDoppiaRipartizioni.NumeroTransazioneOrigine"
         sql += vbCrLf & "   and B.idsede =PartitaDoppiaRipartizioni.IdSedeOrigine"
         sql += vbCrLf & "  and (     "
