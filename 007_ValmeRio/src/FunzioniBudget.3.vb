@@ -329,7 +329,7 @@ errorHappened:
 
         End If
         rs13 = New ADODB.Recordset
-        ' Any error resumes at nWrite, which reopens the same query.
+        ' Any error ends the function, returning the total read so far.
         On Error GoTo ChiudiAll
 nWrite:
 
@@ -344,7 +344,7 @@ nWrite:
         Exit Function
 
 ChiudiAll:
-        Resume nWrite
+        Exit Function
 
     End Function
     ''' <summary>
@@ -363,9 +363,9 @@ ChiudiAll:
 
         If IsNothing.IsNt(Mese) = False Then
             ' Mese picks the column mese<N>. For example, Mese 3 sums mese3.
-            Ssql = Ssql & " SUM(ProventiPartners.mese" & Mese & ") "
+            sql = sql & " SUM(ProventiPartners.mese" & Mese & ") AS Previsione "
         Else
-            Ssql = Ssql & " SUM(ProventiPartners.Importo) "
+            sql = sql & " SUM(ProventiPartners.Importo) AS Previsione "
         End If
 
         sql = sql & vbCrLf & "     FROM         ProventiPartners "
@@ -376,12 +376,12 @@ ChiudiAll:
         sql = sql & vbCrLf & " AND ProventiPartners.idsede > 1 "
         sql = sql & vbCrLf & " AND (ProventiPartners.idtipocontributo = 1 or ProventiPartners.idtipocontributo = 4) "
         If Prima = True Then
-            Ssql = Ssql & " anno < " & Anno
+            sql = sql & " AND anno < " & Anno
         ElseIf Dopo = True Then
-            Ssql = Ssql & " anno > " & Anno
+            sql = sql & " AND anno > " & Anno
         Else
             If IsNothing.IsNt(Anno) = False Then
-                Ssql = Ssql & " anno = " & Anno
+                sql = sql & " AND anno = " & Anno
             End If
         End If
         rs.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
@@ -482,7 +482,7 @@ ChiudiAll:
 
         End If
         rs13 = New ADODB.Recordset
-        ' Any error resumes at nWrite, which reopens the same query.
+        ' Any error ends the function, returning the total read so far.
         On Error GoTo ChiudiAll
 nWrite:
 
@@ -497,7 +497,7 @@ nWrite:
         Exit Function
 
 ChiudiAll:
-        Resume nWrite
+        Exit Function
 
     End Function
 End Module
