@@ -158,7 +158,7 @@ L0:
 L1:
         ' The message includes the generated SQL, so the failing query can be read.
         MsgBox(Err.Description & vbCrLf & ssq)
-        Resume L0
+        Exit Function
     End Function
 
     ''' <summary>
@@ -275,7 +275,7 @@ L0:
         End With
         Exit Function
 L1:
-        Resume L0
+        Exit Function
     End Function
 
     ''' <summary>
@@ -367,7 +367,7 @@ L0:
         End With
         Exit Function
 L1:
-        Resume L0
+        Exit Function
     End Function
 
     ''' <summary>
@@ -393,7 +393,7 @@ L1:
         End If
         ssq = ssq & " )"
         If Not IsNt(C_Progetto) Then
-            ssq = ssq & " and   (C.idprogettorendiconto = " & C_Sede & ")"
+            ssq = ssq & " and   (C.idprogettorendiconto = " & C_Progetto & ")"
         ElseIf Not IsNt(C_Sede) Then
             ssq = ssq & " and   (C.idsedecompetenza = " & C_Sede & ")"
         End If
@@ -482,6 +482,6 @@ L0:
         End With
         Exit Function
 L1:
-        Resume L0
+        Exit Function
     End Function
 End Module
