@@ -171,7 +171,7 @@ errore:
         ssq = ssq & " or"
         ssq = ssq & " z.idconto = " & Id_contoApertura()
         ssq = ssq & " ))) "
-        If LCase(ApriDbSede.Nome_Azienda) Like "%cosv%" Then
+        If LCase(ApriDbSede.Nome_Azienda) Like "*cosv*" Then
             ssq = ssq & " and ( EXISTS"
             ssq = ssq & " (SELECT B.idconto FROM  " & NomeContabilità & " AS B INNER JOIN Conti on b.idconto=Conti.idconto"
             ssq = ssq & "  WHERE"
@@ -284,7 +284,7 @@ errore:
         ssq = ssq & " z.idconto = " & Id_contoApertura()
         ssq = ssq & " ))) "
         'rivisiione conti
-        If LCase(ApriDbSede.Nome_Azienda) Like "%cosv%" Then
+        If LCase(ApriDbSede.Nome_Azienda) Like "*cosv*" Then
             ssq = ssq & " and ( EXISTS"
             ssq = ssq & " (SELECT B.idconto FROM  " & NomeContabilità & " AS B INNER JOIN Conti ON  B.IdConto=Conti.idconto "
             ssq = ssq & "  WHERE"
@@ -345,7 +345,7 @@ errore:
         ssq = ssq & " z.idconto = " & Id_contoApertura()
         ssq = ssq & " ))) "
         'rivisiione conti
-        If LCase(ApriDbSede.Nome_Azienda) Like "%cosv%" Then
+        If LCase(ApriDbSede.Nome_Azienda) Like "*cosv*" Then
             ssq = ssq & " and ( EXISTS"
             ssq = ssq & " (SELECT B.idconto FROM  " & NomeContabilità & " AS B INNER JOIN Conti on B.IdConto= Conti.idconto"
             ssq = ssq & "  WHERE"
