@@ -400,7 +400,7 @@ Partial Module FunzioniBudget
         ' wildcards, so several rows can match and only the first is read.
         sql = sql & vbCrLf & " budgetitem like '" & Replace(Stringa, "'", "''") & "'"
         Mr.Open(sql, cn, 1, 2)
-        If Mr.EOF = False AndAlso IsNt(Mr.Fields("BudgetItem").Value) = False Then
+        If Mr.EOF = False AndAlso IsNt(Mr.Fields("BudgetItem").Value) = False AndAlso IsNt(Mr.Fields("Dt1").Value) = False Then
             F_DesLiv1 = Mr.Fields("Dt1").Value
         End If
 
@@ -424,7 +424,7 @@ Partial Module FunzioniBudget
         sql = sql & vbCrLf & " and"
         sql = sql & vbCrLf & " budgetitem like '" & Replace(Stringa, "'", "''") & "'"
         Mr.Open(sql, cn, 1, 2)
-        If Mr.EOF = False AndAlso IsNt(Mr.Fields("BudgetItem").Value) = False Then
+        If Mr.EOF = False AndAlso IsNt(Mr.Fields("BudgetItem").Value) = False AndAlso IsNt(Mr.Fields("Dt2").Value) = False Then
             F_DesLiv2 = Mr.Fields("Dt2").Value
         End If
 
@@ -448,7 +448,7 @@ Partial Module FunzioniBudget
         sql = sql & vbCrLf & " and"
         sql = sql & vbCrLf & " budgetitem like '" & Replace(Stringa, "'", "''") & "'"
         Mr.Open(sql, cn, 1, 2)
-        If Mr.EOF = False AndAlso IsNt(Mr.Fields("BudgetItem").Value) = False Then
+        If Mr.EOF = False AndAlso IsNt(Mr.Fields("BudgetItem").Value) = False AndAlso IsNt(Mr.Fields("Dt3").Value) = False Then
             F_DesLiv3 = Mr.Fields("Dt3").Value
         End If
 
@@ -497,7 +497,7 @@ Partial Module FunzioniBudget
         sql = sql & vbCrLf & " and"
         sql = sql & vbCrLf & " budgetitem like '" & Replace(Stringa, "'", "''") & "'"
         Mr.Open(sql, cn, 1, 2)
-        If Mr.EOF = False AndAlso IsNt(Mr.Fields("BudgetItem").Value) = False Then
+        If Mr.EOF = False AndAlso IsNt(Mr.Fields("BudgetItem").Value) = False AndAlso IsNt(Mr.Fields("t2").Value) = False Then
             F_liv2 = Mr.Fields("t2").Value
         End If
 
@@ -521,7 +521,7 @@ Partial Module FunzioniBudget
         sql = sql & vbCrLf & " and"
         sql = sql & vbCrLf & " budgetitem like '" & Replace(Stringa, "'", "''") & "'"
         Mr.Open(sql, cn, 1, 2)
-        If Mr.EOF = False AndAlso IsNt(Mr.Fields("BudgetItem").Value) = False Then
+        If Mr.EOF = False AndAlso IsNt(Mr.Fields("BudgetItem").Value) = False AndAlso IsNt(Mr.Fields("t3").Value) = False Then
             F_liv3 = Mr.Fields("t3").Value
         End If
 
