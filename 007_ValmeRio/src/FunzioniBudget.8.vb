@@ -9,7 +9,7 @@ Partial Module FunzioniBudget
 
         Dim Flag As Boolean
 
-        ' Drop fails when the view does not exist, so errors are ignored until the CREATE is run.
+        ' Drop fails when the view does not exist, so errors are ignored until the budget columns are built.
         On Error Resume Next
 
         If IsNothing.IsNt(C_Progetto) Then
@@ -83,6 +83,8 @@ Partial Module FunzioniBudget
         ' budgetproposal and the expenses_x_y columns. Both branches must give the same column
         ' names in the same order, because the placeholder UNION below matches columns by
         ' position.
+        On Error GoTo L0
+
         If Id_Valuta = 1001 Then
 
             Ssql = Ssql & vbCrLf & "cast(sum(" & Nome_tabella & ".BudgetApproved) AS decimal(18, 2)) as FirstBudgetApproved,"
@@ -292,7 +294,7 @@ Partial Module FunzioniBudget
         ' Dropping DateReport may fail when the view does not exist, so that error is ignored.
         On Error Resume Next
 
-        cn.Execute("DROP VIEW DateReport" & NomePc)
+        cn.Execute("DROP VIEW [DateReport" & NomePc & "]")
         On Error GoTo L0
 
         ' The name includes NomePc, so machines with different NomePc values do not overwrite each
