@@ -15,7 +15,7 @@ Partial Module FunzioniBudget
         Dim DataInizio1 As Date
         Dim DataFine As Date
         ' The view name carries NomePc, so each workstation drops and rebuilds only its own view.
-        Ssql = "drop view EstraiBudget" & NomePc
+        Ssql = "drop view [EstraiBudget" & NomePc & "]"
         cn.Execute(Ssql)
         ' CaricaDateReport receives C_Progetto, while everything below is built from the
         ' module-level Id_Progetto.
@@ -198,9 +198,8 @@ Partial Module FunzioniBudget
         Ssql = Ssql & vbCrLf & Nome_tabella & ".idValuta, "
         Ssql = Ssql & vbCrLf & Nome_tabella & ".ContoReport, "
         Ssql = Ssql & vbCrLf & Nome_tabella & ".NomeConto, "
-        ' PContribution is grouped on but not selected, so an account with several distinct
-        ' PContribution values yields one row per value rather than a single row.
-        Ssql = Ssql & vbCrLf & Nome_tabella & ".PContribution,  "
+        ' PContribution is not grouped on, so an account with several distinct PContribution
+        ' values still yields a single row.
         Ssql = Ssql & vbCrLf & Nome_tabella & ".idValuta "
         Ssql = Ssql & vbCrLf & ", conti.number"
         Ssql = Ssql + vbCrLf & ", Gruppicoge.BudgetItem  "
@@ -242,7 +241,7 @@ ERR_:
         Dim DataInizio1 As Date
         Dim DataFine As Date
         ' The drop failing because no view exists yet is ignored by Resume Next above.
-        Ssql = "drop view EstraiBudget" & NomePc
+        Ssql = "drop view [EstraiBudget" & NomePc & "]"
         cn.Execute(Ssql)
         CaricaDateReport(C_Progetto)
         If IsLd("Gestione_BudgetTabUn") = True Then
