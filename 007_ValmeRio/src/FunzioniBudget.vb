@@ -14,7 +14,7 @@ Partial Module FunzioniBudget
     Public Stringa_UnioneIDProposta As String
     Public RipetiCambi As Boolean
     '*************************************************************************************
-    Public Sub CaricaArrayDateInterim(ByVal C_Progetto As Double, ByVal F As Integer, ByVal DateArray() As Date)
+    Public Sub CaricaArrayDateInterim(ByVal C_Progetto As Double, ByRef F As Integer, ByRef DateArray() As Date)
 
         Dim M As Date
         Dim x As Integer
@@ -25,7 +25,7 @@ Partial Module FunzioniBudget
         sql = sql & vbCrLf & " FROM datereport"
         sql = sql & vbCrLf & " WHERE "
         sql = sql & vbCrLf & " KindOfReport= 'Report' "
-        sql = sql & vbCrLf & " and ID =  " & Id_Progetto
+        sql = sql & vbCrLf & " and ID =  " & C_Progetto
         sql = sql & vbCrLf & " AND IdData < " & MinoreStringaData(M)
         With rrcd1
             .Open(sql, cn, 1, 2)
@@ -140,7 +140,7 @@ Partial Module FunzioniBudget
         sql += vbCrLf & " where "
         sql += vbCrLf & " EXISTS (Select idconto FROM Conti"
         sql += vbCrLf & " Where IdProgetto =" & C_progetto
-        sql += vbCrLf & " AND  IdConto =Conti.IdConto)"
+        sql += vbCrLf & " AND  Conti.IdConto =ContiRes.IdConto)"
         sql += vbCrLf & " AND Exists ( select idConto  "
         sql += vbCrLf & " from ContiForfait"
         sql += vbCrLf & " where "
@@ -163,6 +163,7 @@ errore:
         ' which matches the Res1 to Res20 columns of ContiRes; it is never lowered.
         sql = "Update progetti Set IdConto1 = (Select Max(NrRes) From Partitadoppia where idprogetto =" & C_progetto & " AND  NrRes  > 0 and NrRes < 21)"
         sql = sql & vbCrLf & " WHERE  (Select Max(NrRes) From Partitadoppia where idprogetto =" & C_progetto & " AND  NrRes > 0 And NrRes < 21) > Idconto1"
+        sql = sql & vbCrLf & " AND id = " & C_progetto
         cn.Execute(sql, , 128)
         ' Runs after the update so ContiRes gets rows for any new accounts before the reserve
         ' count is read back.
@@ -310,15 +311,15 @@ errore:
         Ssql = Ssql & i
         Ssql = Ssql & " )"
         If Not IsNt(C_tipo) Then
-            Ssql = Ssql & " and idtipo = " & C_tipo
+            Ssql = Ssql & ") and idtipo = " & C_tipo
         Else
-            Ssql = Ssql & " and idtipo = 1"
+            Ssql = Ssql & ") and idtipo = 1"
         End If
         If Not IsNt(C_finanziatore) Then
             ' Apostrophes are doubled so the funder name stays inside the SQL literal.
-            Ssql = Ssql & ") and finanziatore like '" & Replace(C_finanziatore, "'", "''") & "'"
+            Ssql = Ssql & " and finanziatore like '" & Replace(C_finanziatore, "'", "''") & "'"
         Else
-            Ssql = Ssql & ") and finanziatore like 'ONG'"
+            Ssql = Ssql & " and finanziatore like 'ONG'"
         End If
 
         Dim RR As New ADODB.Recordset
