@@ -207,7 +207,7 @@ L0:
             Rig = Rig + 1
             FormattaRiga(Rig, C_periodo + 11)
             '            mettiamo il giallo sul rigo che mi introduce il total category
-            If (IsNt(i) = False) And (i <> rrcd1!category) Then
+            If (IsNt(i) = False) And (i <> rrcd1!category & "") Then
                 prg = Rig - 1
                 rg1 = Rig - Ico
                 ' Sums the rows from Ico down to the row above. With accounts on rows 5 to 8 and
@@ -278,11 +278,11 @@ L0:
                 Rig = Rig + 1
                 FormattaRiga(Rig, C_periodo + 11)
                 Col = 0
-                i = rrcd1!category
+                i = rrcd1!category & ""
             End If
             'descrizione
             If IsNt(i) Then
-                i = rrcd1!category
+                i = rrcd1!category & ""
             End If
             Col = Col + 1
             MyXl.Application.Cells(Rig, Col).Value = rrcd1!ContoReport
@@ -462,6 +462,7 @@ Salta1:
         prg = Rig - 1
         rg1 = Rig - Ico
         Stringa = "=Somma(R[-" & rg1 & "]C:R[-1]C)"
+        If rg1 = 0 Then Stringa = "0"
 
         arrayrigheD(rrD) = Rig
 
