@@ -271,7 +271,7 @@ Partial Module FunzioniXlsBudget
         Col = Col + 1
         ' The same relative string sums the four rows above it in columns B, D and E, that is
         ' B35:B38, D35:D38 and E35:E38.
-        Stringa = "=Somma(R[-4]C:R[-1]C)"
+        Stringa = "=SUM(R[-4]C:R[-1]C)"
         MyXl.Application.Cells(Rig, Col).Value = Stringa
         Col = Col + 1
         Col = Col + 1
