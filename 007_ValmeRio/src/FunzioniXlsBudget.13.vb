@@ -59,18 +59,13 @@ Partial Module FunzioniXlsBudget
         'con l'avvento della Nuova Contazione occorre gestire la valuta ( per ora in €)
         MyXl.Application.Cells(5, 7).Value = "Currency : " & CaricaValore("valute", "descrizione", "id", Id_Valuta)
 
-        ' Each pass writes five titles into one cell, so columns 1 to 8 keep only "Last Budget
-        ' Approved ".
-        For N = 0 To 7
+        ' Each pass writes one of the five titles into its own column, from column 1 to 5.
+        For N = 0 To 4
 
             Col = Col + 1
 
             MyXl.Application.Cells(7, Col).Font.Bold = True
-            MyXl.Application.Cells(7, Col).Value = "Category"
-            MyXl.Application.Cells(7, Col).Value = "Budget Item"
-            MyXl.Application.Cells(7, Col).Value = "Description "
-            MyXl.Application.Cells(7, Col).Value = "Currency "
-            MyXl.Application.Cells(7, Col).Value = "Last Budget Approved "
+            MyXl.Application.Cells(7, Col).Value = Choose(N + 1, "Category", "Budget Item", "Description ", "Currency ", "Last Budget Approved ")
         Next
 
 
@@ -193,9 +188,9 @@ Partial Module FunzioniXlsBudget
 L0:
 
         MsgBox(Err.Description)
-        ' Any error after the handler is set shows its message and continues with the next
-        ' statement, so the steps that follow still run.
-        Resume Next
+        ' Any error after the handler is set shows its message and is then passed on to the
+        ' caller, so the steps that follow do not run.
+        Err.Raise(Err.Number, Err.Source, Err.Description)
 
     End Sub
 End Module
