@@ -214,7 +214,7 @@ Friend Class CondizioniPagamentoDecorrenza
 	Private Sub Descrizione_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Descrizione.Enter
 
 
-		If IsNt(Descrizione.Text) = False Then
+		If IsNt(Descrizione.Text) = True Then
 
 			If IsNt(GiornoScadenza.Text) = False Then
 				' Builds the description, e.g. days 10 and 20 with Mese1 = 8 give "Sc.il 10 - 20
@@ -235,8 +235,6 @@ Friend Class CondizioniPagamentoDecorrenza
 			End If
 			Descrizione.Text = Descrizione.Text & " del mese"
 
-		End If
-
 		If IsNt(Mese1.Text) = False Then
 			' The month text is used as the index into ArrMese1, so it must be a number from 1 to
 			' 12 to show a name.
@@ -249,6 +247,8 @@ Friend Class CondizioniPagamentoDecorrenza
 
 		If IsNt(Mese3.Text) = False Then
 			Descrizione.Text = Descrizione.Text & "  " & ArrMese1(Mese3.Text)
+		End If
+
 		End If
 
 		' Selects the whole text, so typing replaces the generated description instead of adding
