@@ -183,12 +183,12 @@ Friend Class CondizioniPagamentoDecorrenza
 
     End Sub
     ''' <summary>
-    ''' Rebuilds the description each time the box is entered. For example, days 10 and 20 with
+    ''' Builds the description when the box is entered empty. For example, days 10 and 20 with
     ''' excluded month 8 give "Sc.il 10 - 20 del mese escluso Agosto".
     ''' </summary>
     Private Sub Descrizione_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Descrizione.Enter
 
-        If IsNt(Descrizione.Text) = False Then
+        If IsNt(Descrizione.Text) = True Then
 
             If IsNt(GiornoScadenza.Text) = False Then
                 Descrizione.Text = "Sc.il " + GiornoScadenza.Text
@@ -214,8 +214,6 @@ Friend Class CondizioniPagamentoDecorrenza
 
             Descrizione.Text = Descrizione.Text + " del mese"
 
-        End If
-
         If IsNt(Mese1.Text) = False Then
 
             ' CInt fails on non-numeric month text. No error handler is active here, so that error
@@ -233,6 +231,8 @@ Friend Class CondizioniPagamentoDecorrenza
         If IsNt(Mese3.Text) = False Then
 
             Descrizione.Text = Descrizione.Text + "  " + ArrMese1(CInt(Mese3.Text))
+
+        End If
 
         End If
 
