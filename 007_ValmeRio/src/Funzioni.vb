@@ -34,7 +34,7 @@ Module Funzioni
 	
 	
 	Public Function GiveIdPercipientiT() As Double
-		On Error Resume Next
+		On Error GoTo ErrPercipienti
 		
 		
 		
@@ -59,10 +59,13 @@ Module Funzioni
 		GiveIdPercipientiT = X
 		Exit Function
 		
+ErrPercipienti:
 		MsgBox(Err.Description)
+		Dim mErrNum As Integer = Err.Number
+		Dim mErrDesc As String = Err.Description
         SalvaInTxtComando(sql)
 
-        Resume Next
+        Err.Raise(mErrNum, , mErrDesc)
     End Function
 
     Public Sub GiveIdConto()
@@ -186,7 +189,7 @@ Module Funzioni
 		
 L1: 
 		MsgBox(Err.Description)
-        Resume
+        Exit Sub
 
     End Sub
 
@@ -287,7 +290,7 @@ L1:
 				
 			Rs.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 			
-			If  Not Rs.EOF And Not IsNt(Rs.Fields("InfoEuro").Value) Then
+			If  Not Rs.EOF AndAlso Not IsNt(Rs.Fields("InfoEuro").Value) Then
 				ProgettoInforEuro = True
 			End If
 			
@@ -353,7 +356,7 @@ L1:
         End If
 
 
-        If rrcd22.Fields("incorso").Value = True Then
+        If Not IsNt(rrcd22.Fields("incorso").Value) AndAlso rrcd22.Fields("incorso").Value = True Then
             MsgBox("Computing still running")
             ElaborazioniBilanci = True
             rrcd22.Close()
@@ -579,6 +582,7 @@ L1:
                         verofalso = False
                         Rp.Close()
                         Rs.Close()
+                        DataDefinitivaProgettoLeggi = False
                         Exit Function
                     End If
                 End If
