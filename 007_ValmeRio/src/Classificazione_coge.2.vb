@@ -4,8 +4,7 @@ Partial Friend Class Classificazione_coge
     '#################  Generici########################
 
     Private Sub FormattaGCLocale()
-        ' Any failing field or update is skipped, and the loop carries on with the next statement.
-        On Error Resume Next
+        On Error GoTo ErrFormattaGCLocale
 
         Dim Chiave, ch2, ch3 As Integer
         ch2 = Mastro_lungo()
@@ -68,7 +67,6 @@ Partial Friend Class Classificazione_coge
             rrcd1.Fields("budgetitem").Value = rrcd1.Fields("budgetitem").Value & "." & Stringa
             rrcd1.Fields("number").Value = Stringa
 
-            Stringa = Format(rrcd1.Fields("number1").Value, formato)
             Stringa = FormatIntZero(rrcd1.Fields("Number1").Value, O_SottoConto, "0")
 
             rrcd1.Fields("budgetitem").Value = rrcd1.Fields("budgetitem").Value & "." & Stringa
@@ -89,7 +87,14 @@ Partial Friend Class Classificazione_coge
 
         rrcd1.Close()
         ProgressBar1.Visible = False
-
+        Exit Sub
+ErrFormattaGCLocale:
+        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        ProgressBar1.Visible = False
+        MsgBox(Err.Description)
     End Sub
     Private Sub FormattaGC()
         On Error GoTo ErrFormattaGC
