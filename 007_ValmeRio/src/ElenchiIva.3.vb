@@ -187,6 +187,7 @@ errato:
         End With
 
 RitornoErr:
+        If K.State <> 0 Then K.Close()
 
         Exit Sub
 
