@@ -689,10 +689,13 @@ Partial Friend Class EsportaInExcel
 
             ' HAVING again follows the last key of this arm, so it filters only this arm's groups.
             If Check9.CheckState = System.Windows.Forms.CheckState.Checked Then
-
-                RaggruppamentoRicerca += "" & vbCrLf & " having not SUM(P.EuroDepositi - P.EuroPrelievi)  =0 "
-                RaggruppamentoRicerca += "" & vbCrLf & " or not SUM(P.ImportoDepositi - P.ImportoPrelievi) =0 "
-
+                If Len(RaggruppamentoRicerca) = lunghezza Then
+                    VariabiliComuni.sql += "" & vbCrLf & " having not SUM(P.EuroDepositi - P.EuroPrelievi)  =0 "
+                    VariabiliComuni.sql += "" & vbCrLf & " or not SUM(P.ImportoDepositi - P.ImportoPrelievi) =0 "
+                Else
+                    RaggruppamentoRicerca += "" & vbCrLf & " having not SUM(P.EuroDepositi - P.EuroPrelievi)  =0 "
+                    RaggruppamentoRicerca += "" & vbCrLf & " or not SUM(P.ImportoDepositi - P.ImportoPrelievi) =0 "
+                End If
             End If
             If Not IsNothing.IsNt(RaggruppamentoRicerca) Then
 
@@ -1003,10 +1006,13 @@ Partial Friend Class EsportaInExcel
 
             ' This HAVING applies only to the second arm, before the two arms are merged.
             If Check9.CheckState = System.Windows.Forms.CheckState.Checked Then
-
-                RaggruppamentoRicerca += "" & vbCrLf & " having not SUM(P.EuroDepositi - P.EuroPrelievi)  =0 "
-                RaggruppamentoRicerca += "" & vbCrLf & " or not SUM(P.ImportoDepositi - P.ImportoPrelievi) =0 "
-
+                If Len(RaggruppamentoRicerca) = lunghezza Then
+                    VariabiliComuni.sql += "" & vbCrLf & " having not SUM(P.EuroDepositi - P.EuroPrelievi)  =0 "
+                    VariabiliComuni.sql += "" & vbCrLf & " or not SUM(P.ImportoDepositi - P.ImportoPrelievi) =0 "
+                Else
+                    RaggruppamentoRicerca += "" & vbCrLf & " having not SUM(P.EuroDepositi - P.EuroPrelievi)  =0 "
+                    RaggruppamentoRicerca += "" & vbCrLf & " or not SUM(P.ImportoDepositi - P.ImportoPrelievi) =0 "
+                End If
             End If
             If Not IsNothing.IsNt(RaggruppamentoRicerca) Then
 
