@@ -107,7 +107,7 @@ Partial Module ImportaInHq1
         On Error Resume Next
         ' The procedure name carries NomePc, so each machine has its own export procedure. If none
         ' exists, the DROP error is skipped.
-        sql = " DROP PROCEDURE Sp_ExpTabella" & NomePc & vbCrLf
+        sql = " DROP PROCEDURE [Sp_ExpTabella" & NomePc & "]" & vbCrLf
         cn.Execute(sql)
 
 

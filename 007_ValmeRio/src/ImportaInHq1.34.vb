@@ -339,7 +339,7 @@ Partial Module ImportaInHq1
             End If
             ' The drop fails when the procedure does not exist yet, and that error is ignored.
             On Error Resume Next
-            sql = vbCrLf & "" & " DROP PROCEDURE " & "Sp_ImpTabella" & NomePc & vbCrLf
+            sql = vbCrLf & "" & " DROP PROCEDURE " & "[Sp_ImpTabella" & NomePc & "]" & vbCrLf
             cn.Execute(sql)
             ' From here on, failures jump to NextP instead of the general handler.
             t = 0
@@ -378,7 +378,7 @@ RiprovaImp:
             GoTo SaltaP
 EndP:
             ' After the procedure is created, this is where the copy actually runs.
-            cn.Execute("Sp_ImpTabella" & NomePc)
+            cn.Execute("[Sp_ImpTabella" & NomePc & "]")
 SaltaP:
             On Error GoTo errImp
             ' For every office except the head office, delete entries after its defined date that

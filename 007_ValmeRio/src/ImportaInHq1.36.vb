@@ -241,7 +241,7 @@ ContinuaImport:
             ' The drop fails when the procedure does not exist yet, for example on the first
             ' batch. That error is ignored.
             On Error Resume Next
-            SpSql = vbCrLf & " DROP PROCEDURE Sp_ExpTabella" & NomePc & vbCrLf
+            SpSql = vbCrLf & " DROP PROCEDURE [Sp_ExpTabella" & NomePc & "]" & vbCrLf
             cn.Execute(SpSql)
             ' From here on an error goes to ErrImport1, which shrinks the batch, instead of
             ' ErrImport, which only shows a message.
@@ -254,7 +254,7 @@ ContinuaImport:
             SpSql = SpSql & "End " & vbCrLf
 
             cn.Execute(SpSql)
-            cn.Execute("Sp_ExpTabella" & NomePc)
+            cn.Execute("[Sp_ExpTabella" & NomePc & "]")
 
             ' The next batch starts on day 1 of the month after the last one ended. DateSerial
             ' carries a month past 12 into the next year, so month 13 of 2020 becomes January

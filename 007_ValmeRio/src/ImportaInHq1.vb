@@ -15,7 +15,7 @@ Partial Module ImportaInHq1
         ' The drop fails when no earlier procedure exists, so that error is ignored.
         On Error Resume Next
         cn_Synchro.Execute("
-                       DROP PROCEDURE Sp_ImpTabella" & NomePc & "
+                       DROP PROCEDURE [Sp_ImpTabella" & NomePc & "]
                        ")
         On Error GoTo err_
         Dim Sql As String = vbNullString
@@ -30,7 +30,7 @@ Partial Module ImportaInHq1
         Sql = Sql & "End " & vbCrLf
         cn_Synchro.Execute(Sql)
 
-        cn_Synchro.Execute("Sp_ImpTabella" & NomePc)
+        cn_Synchro.Execute("[Sp_ImpTabella" & NomePc & "]")
         Exit Sub
 err_:
         MsgBox(Err.Description)
@@ -43,7 +43,7 @@ err_:
 
         On Error Resume Next
         cn.Execute("
-                       DROP PROCEDURE Sp_ExpTabella" & NomePc & "
+                       DROP PROCEDURE [Sp_ExpTabella" & NomePc & "]
                        ")
         On Error GoTo err_
         Dim Sql As String = vbNullString
@@ -57,7 +57,7 @@ err_:
 
         cn.Execute(Sql)
 
-        cn.Execute("Sp_ExpTabella" & NomePc)
+        cn.Execute("[Sp_ExpTabella" & NomePc & "]")
         Exit Sub
 err_:
         MsgBox(Err.Description)
