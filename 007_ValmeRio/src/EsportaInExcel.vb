@@ -633,7 +633,7 @@ Partial Friend Class EsportaInExcel
             StringaAgg = StringaAgg & MaggioreStringaData(CDate(DataInizio.Text))
 
 
-        ElseIf CDate(DataInizio.Text) < F_DataBilancio() Then
+        ElseIf CDate(DataInizio.Text) < F_DataEsercizio() Then
             If Check2.CheckState = 1 Then
                 StringaAgg = StringaAgg & vbCrLf & " P.datatransazione "
             Else
