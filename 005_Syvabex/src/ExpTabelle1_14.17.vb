@@ -315,7 +315,7 @@ Gest_Err:
             On Error Resume Next
             ' The procedure name carries NomePc, so each machine drops and recreates only its own
             ' procedure.
-            sql = vbCrLf & "" & " DROP PROCEDURE Sp_ExpTabella" & NomePc & vbCrLf & ""
+            sql = vbCrLf & "" & " DROP PROCEDURE [Sp_ExpTabella" & NomePc & "]" & vbCrLf & ""
             cn.Execute(sql)
             ' The INSERT ... SELECT is wrapped in a procedure body, created on cn below and then
             ' called by name.
@@ -550,7 +550,7 @@ Gest_Err:
             Ssql = Ssql & vbCrLf & "End " & vbCrLf
 
             cn.Execute(Ssql)
-            cn.Execute("Sp_ExpTabella" & NomePc)
+            cn.Execute("[Sp_ExpTabella" & NomePc & "]")
             ' Shows the city of branch i, looked up in elencosedi, while the export runs.
             Creadblocale.lblStep3.Text = "Esporta Tabelle ........." & vbCrLf & "Partita Doppia " & CaricaValore("elencosedi", "città", "idsede", i)
             Creadblocale.Refresh()

@@ -78,7 +78,7 @@ nuovo:
             On Error Resume Next
             ' The procedure name carries NomePc, so runs with a different NomePc do not drop each
             ' other's procedure.
-            sql = vbCrLf & " DROP PROCEDURE Sp_ExpTabella" & NomePc & vbCrLf
+            sql = vbCrLf & " DROP PROCEDURE [Sp_ExpTabella" & NomePc & "]" & vbCrLf
             cn.Execute(sql)
             Ssql = "CREATE PROCEDURE [Sp_ExpTabella" & NomePc & "]" & vbCrLf
             Ssql = Ssql & vbCrLf & "AS " & vbCrLf
@@ -313,7 +313,7 @@ nuovo:
             cn.Execute(Ssql)
             ' The procedure is created first and then run; the INSERT happens only in this second
             ' call.
-            cn.Execute("Sp_ExpTabella" & NomePc)
+            cn.Execute("[Sp_ExpTabella" & NomePc & "]")
             Creadblocale.lblStep3.Text = "Esporta Tabelle....." &
                "Partita Doppia " &
                DateSerial(Year(dal_data), Month(dal_data) + mesi, 0) _

@@ -333,7 +333,7 @@ Partial Module ImportaInHq1
         On Error Resume Next
         ' The procedure name ends with NomePc, so each PC drops only its own procedure. It is
         ' dropped after the run so that no copy is left in the database.
-        sql = " DROP PROCEDURE Sp_ExpTabella" & NomePc & vbCrLf
+        sql = " DROP PROCEDURE [Sp_ExpTabella" & NomePc & "]" & vbCrLf
         cn.Execute(sql)
     End Sub
 

@@ -327,7 +327,7 @@ Partial Module ImportaInHq1
         ' the next line.
         On Error Resume Next
 
-        sql = " DROP PROCEDURE Sp_ExpTabella" & NomePc & vbCrLf
+        sql = " DROP PROCEDURE [Sp_ExpTabella" & NomePc & "]" & vbCrLf
         cn_Synchro.Execute(sql)
 
         Exit Sub

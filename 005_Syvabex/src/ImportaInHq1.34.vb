@@ -291,7 +291,7 @@ ok:
                     ' On the first pass the procedure may not exist yet, so any error from the
                     ' DROP is ignored.
                     On Error Resume Next
-                    sql = vbCrLf & " DROP PROCEDURE Sp_ImpTabella" & NomePc & vbCrLf
+                    sql = vbCrLf & " DROP PROCEDURE [Sp_ImpTabella" & NomePc & "]" & vbCrLf
                     cn.Execute(sql)
 
                     On Error GoTo ErroreProcedura
@@ -309,7 +309,7 @@ ok:
 
                     On Error GoTo ErroreProcedura
                     ' Any failure while creating or running the procedure goes to ErroreProcedura.
-                    cn.Execute("Sp_ImpTabella" & NomePc)
+                    cn.Execute("[Sp_ImpTabella" & NomePc & "]")
 
                     ' Moves to the next month: day 1 after DataEsc_Final, then that month's last
                     ' day. Month 12 + 1 rolls over into January of the next year through

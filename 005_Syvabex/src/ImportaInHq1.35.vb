@@ -245,7 +245,7 @@ Label_A_A:
             ' yet, for example on the first run.
             On Error Resume Next
 
-            InsertIntoMagazzino = vbCrLf & " DROP PROCEDURE Sp_ImpTabella" & NomePc & vbCrLf
+            InsertIntoMagazzino = vbCrLf & " DROP PROCEDURE [Sp_ImpTabella" & NomePc & "]" & vbCrLf
 
             cn.Execute(InsertIntoMagazzino)
             ' From here on, a failure while creating or running the procedure goes to ERR_3, which
@@ -261,7 +261,7 @@ Label_A_A:
             InsertIntoMagazzino = InsertIntoMagazzino & Ssql & vbCrLf
             InsertIntoMagazzino = InsertIntoMagazzino & "End " & vbCrLf
             cn.Execute(InsertIntoMagazzino)
-            cn.Execute("Sp_ImpTabella" & NomePc)
+            cn.Execute("[Sp_ImpTabella" & NomePc & "]")
 
             ' The next window starts on the first of the month after this window's end. A start of
             ' 2024-03-16 with a delta of 12 covers up to 2025-02-28, and the next start is

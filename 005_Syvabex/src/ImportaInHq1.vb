@@ -15,7 +15,7 @@ Partial Module ImportaInHq1
         ' Errors are ignored so the DROP can fail when no procedure exists yet.
         On Error Resume Next
         ' Creo Stored Procedures Delete
-        Tsql = vbCrLf & " DROP PROCEDURE Sp_ImpTabella" & NomePc & vbCrLf
+        Tsql = vbCrLf & " DROP PROCEDURE [Sp_ImpTabella" & NomePc & "]" & vbCrLf
         cn_Synchro.Execute(Tsql)
 
         On Error GoTo Errore
@@ -31,7 +31,7 @@ Partial Module ImportaInHq1
         cn_Synchro.Execute(Tsql)
 
 
-        cn_Synchro.Execute("Sp_ImpTabella" & NomePc)
+        cn_Synchro.Execute("[Sp_ImpTabella" & NomePc & "]")
 
         Exit Sub
 Errore:
@@ -50,7 +50,7 @@ Errore:
 
         On Error Resume Next
         ' Creo Stored Procedures Delete
-        Tsql = vbCrLf & " DROP PROCEDURE Sp_ExpTabella" & NomePc & vbCrLf
+        Tsql = vbCrLf & " DROP PROCEDURE [Sp_ExpTabella" & NomePc & "]" & vbCrLf
         cn.Execute(Tsql)
 
         On Error GoTo Errore
@@ -63,7 +63,7 @@ Errore:
         Tsql = Tsql & "End " & vbCrLf
         cn.Execute(Tsql)
 Operazione:
-        cn.Execute("Sp_ExpTabella" & NomePc)
+        cn.Execute("[Sp_ExpTabella" & NomePc & "]")
 Uscita:
         Exit Sub
 Errore:
