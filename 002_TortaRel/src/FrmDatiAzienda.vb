@@ -145,8 +145,9 @@ Partial Friend Class FrmDatiAzienda
 
 	Private Sub CmdCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CmdCancel.Click
 		' su comando, salva e chiude la procedura
+		Errore = False
 		Call Salvataggio()
-		Me.Close()
+		If Not Errore Then Me.Close()
 
 	End Sub
 
