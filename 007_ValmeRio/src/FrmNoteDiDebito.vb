@@ -62,7 +62,9 @@ Partial Friend Class FrmNoteDiDebito
 
             Elenco.Clear()
 
+            On Error GoTo ErroreElenco
             Elenco.Load(.ExecuteReader)
+            On Error GoTo 0
 
             .Dispose()
         End With
@@ -131,7 +133,12 @@ Partial Friend Class FrmNoteDiDebito
                 DataGrid1.Columns(i).ReadOnly = True
             Next i
         End With
+        Exit Sub
 
+        ' A failing query closes the connection, then its error goes on to the caller as before.
+ErroreElenco:
+        Call Cs_close(cs, m_SQLCmd)
+        Err.Raise(Err.Number, Err.Source, Err.Description)
     End Sub
 
     Private Sub CmdClose_Click(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles CmdClose.Click
