@@ -27,9 +27,9 @@ Friend Class FornitoriScadenziarioVisualizza
     End Sub
 
     Private Sub Ridimensiona()
-        ' Any failure, such as a missing connection or fewer columns, is skipped silently and may
-        ' leave the grid empty or only partly formatted.
-        On Error Resume Next
+        ' A failure while loading the data is shown to the user. Formatting failures, such as
+        ' fewer columns, are skipped silently and may leave the grid only partly formatted.
+        On Error GoTo ErroreCaricamento
         ' Three UNION parts give one row each for the invoice debt, each due date with its amount,
         ' and each payment-made date. Each part fills the other parts' amounts with 0 and their
         ' dates with DataEmissione, so all parts share the same nine columns. UNION drops any row
@@ -156,6 +156,9 @@ Friend Class FornitoriScadenziarioVisualizza
                 .Columns(i).ReadOnly = True
             Next i
         End With
+        Exit Sub
+ErroreCaricamento:
+        MsgBox(Err.Description)
     End Sub
 
     Private Sub FornitoriScadenziarioVisualizza_FormClosed(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
@@ -176,7 +179,9 @@ Friend Class FornitoriScadenziarioVisualizza
         ' SelectAll replaces the user's selection and the clipboard contents. The copy includes
         ' header text because of ClipboardCopyMode.
         DataGrid1.SelectAll()
-        Clipboard.SetDataObject(DataGrid1.GetClipboardContent)
+        Dim ContenutoGriglia As System.Windows.Forms.DataObject = DataGrid1.GetClipboardContent
+        If ContenutoGriglia Is Nothing Then Exit Sub
+        Clipboard.SetDataObject(ContenutoGriglia)
 
         xlSheet.Range("A1").Activate()
         xlSheet.Paste()
