@@ -249,15 +249,15 @@ Partial Module FlussiBilanci
 
         Select Case BitSede
             Case True
-                sql = sql & vbCrLf & " and ( P.IdSedeCompetenza =" & rrcd1.Fields("idsedecompetenza").Value & ")"
-                sql = sql & vbCrLf & " and ( P.IdSedeAmm =" & rrcd1.Fields("idsedeamm").Value & ")"
+                sql = sql & vbCrLf & CondizioneUguale("P.IdSedeCompetenza", rrcd1.Fields("idsedecompetenza").Value)
+                sql = sql & vbCrLf & CondizioneUguale("P.IdSedeAmm", rrcd1.Fields("idsedeamm").Value)
 
             Case Else
         End Select
 
         Select Case BitProject
             Case True
-                sql = sql & vbCrLf & " and ( P.idprogettorendiconto =" & rrcd1.Fields("idprogettorendiconto").Value & ")"
+                sql = sql & vbCrLf & CondizioneUguale("P.idprogettorendiconto", rrcd1.Fields("idprogettorendiconto").Value)
             Case Else
         End Select
 

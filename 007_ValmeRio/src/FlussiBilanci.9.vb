@@ -27,13 +27,13 @@ Partial Module FlussiBilanci
         ' These filters read the current row of rrcd1, so rrcd1 must be positioned on a record.
         Select Case BitSede
             Case Misto
-                sql = sql & vbCrLf & " and ( P.IdSedeCompetenza =" & rrcd1.Fields.Item("idsedecompetenza").Value & ")"
-                sql = sql & vbCrLf & " and ( P.IdSedeAmm =" & rrcd1.Fields.Item("idsedeamm").Value & ")"
+                sql = sql & vbCrLf & CondizioneUguale("P.IdSedeCompetenza", rrcd1.Fields.Item("idsedecompetenza").Value)
+                sql = sql & vbCrLf & CondizioneUguale("P.IdSedeAmm", rrcd1.Fields.Item("idsedeamm").Value)
             Case Else
         End Select
         Select Case BitProject
             Case Misto
-                sql = sql & vbCrLf & " and ( P.idprogettorendiconto =" & rrcd1.Fields.Item("idprogettorendiconto").Value & ")"
+                sql = sql & vbCrLf & CondizioneUguale("P.idprogettorendiconto", rrcd1.Fields.Item("idprogettorendiconto").Value)
             Case Else
         End Select
         ' Keeps a row only if the same transaction, at the same office, also has a line in the
