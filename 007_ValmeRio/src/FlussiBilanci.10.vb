@@ -320,13 +320,10 @@ Partial Module FlussiBilanci
         End If
 
         If IsNt(Id_contoDiffCambioP) = False Then
-            ' These two terms test the outer row P, not B. They therefore remove only the
-            ' exchange-difference lines themselves; other lines of the same transaction stay,
-            ' since the bank check already guarantees a matching B row.
-            sql = sql & vbCrLf & "  OR ( P.idconto = " & (Id_contoDiffCambioP()) & ")"
+            sql = sql & vbCrLf & "  OR ( B.idconto = " & (Id_contoDiffCambioP()) & ")"
         End If
         If IsNt(Id_contoDiffCambioA) = False Then
-            sql = sql & vbCrLf & "  OR ( P.idconto = " & (Id_contoDiffCambioA()) & ")"
+            sql = sql & vbCrLf & "  OR ( B.idconto = " & (Id_contoDiffCambioA()) & ")"
         End If
         ' This term closes the OR group opened with the idmastro tests. New optional accounts must
         ' go before it, each as one balanced parenthesised term.

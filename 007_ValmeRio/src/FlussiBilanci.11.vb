@@ -103,13 +103,11 @@ Partial Module FlussiBilanci
             sql = sql & vbCrLf & "  OR (B.idconto = " & F_ContoInvii() & ")"
         End If
 
-        ' These two test P, not the leg B, so only the rows posted on the exchange-difference
-        ' accounts are dropped, not their whole transaction.
         If IsNt(Id_contoDiffCambioP()) = False Then
-            sql = sql & vbCrLf & "  OR ( P.idconto = " & Id_contoDiffCambioP() & ")"
+            sql = sql & vbCrLf & "  OR ( B.idconto = " & Id_contoDiffCambioP() & ")"
         End If
         If IsNt(Id_contoDiffCambioA()) = False Then
-            sql = sql & vbCrLf & "  OR ( P.idconto = " & Id_contoDiffCambioA() & ")"
+            sql = sql & vbCrLf & "  OR ( B.idconto = " & Id_contoDiffCambioA() & ")"
         End If
 
 

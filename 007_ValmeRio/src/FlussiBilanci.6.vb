@@ -81,12 +81,10 @@ Partial Module FlussiBilanci
 
         'Diff Cambio
         If Not IsNt(Funzioni_leggi_conto_fornitori.Id_contoDiffCambioP()) Then
-            ' These two conditions test the outer row's own account, not B's. A row booked on an
-            ' exchange-difference account is dropped whenever its transaction has any line.
-            sql = sql & vbCrLf & "  OR ( P.idconto = " & Funzioni_leggi_conto_fornitori.Id_contoDiffCambioP() & ")"
+            sql = sql & vbCrLf & "  OR ( B.idconto = " & Funzioni_leggi_conto_fornitori.Id_contoDiffCambioP() & ")"
         End If
         If Not IsNt(Funzioni_leggi_conto_fornitori.Id_contoDiffCambioA()) Then
-            sql = sql & vbCrLf & "  OR ( P.idconto = " & Funzioni_leggi_conto_fornitori.Id_contoDiffCambioA() & ")"
+            sql = sql & vbCrLf & "  OR ( B.idconto = " & Funzioni_leggi_conto_fornitori.Id_contoDiffCambioA() & ")"
         End If
 
         ' Closes the OR list, the NOT EXISTS subquery and its outer parenthesis in one go.
