@@ -264,7 +264,7 @@ ContinuaErrore:
         On Error Resume Next
 
         'cancella la view per sicurezza prima di ricrearla
-        Ssql = "drop view EstraiBudget" + ApriDbSede.NomePc
+        Ssql = "drop view [EstraiBudget" + ApriDbSede.NomePc + "]"
         cn.Execute(Ssql)
 
         Dim N_titoli As Integer = F_ContaTitoli(C_Progetto)
@@ -439,7 +439,7 @@ ContinuaErrore:
         CaricaDateReport(C_progetto)
         ' Only the drop may fail silently; CREATE VIEW errors are shown to the user.
         On Error Resume Next
-        cn.Execute("DROP VIEW DateReport" + ApriDbSede.NomePc)
+        cn.Execute("DROP VIEW [DateReport" + ApriDbSede.NomePc + "]")
         On Error GoTo ContinuaErrore
         Ssql = " CREATE VIEW [DateReport" + ApriDbSede.NomePc + "] AS ("
 
