@@ -404,7 +404,6 @@ ContinuaErrore:
         Ssql = Ssql + vbCrLf + Nome_Tabella + ".idValuta, "
         Ssql = Ssql + vbCrLf + Nome_Tabella + ".ContoReport, "
         Ssql = Ssql + vbCrLf + Nome_Tabella + ".NomeConto, "
-        Ssql = Ssql + vbCrLf + Nome_Tabella + ".PContribution,  "
         '10.02.20 Finales
         Ssql = Ssql + vbCrLf + Nome_Tabella + ".idValuta "
 
