@@ -347,8 +347,8 @@ Partial Friend Class Dettaglio_conti
 				rrcd1.MoveNext()
 				
 			Loop 
-			rrcd1.Close()
 		End If
+		rrcd1.Close()
 		
 		' All remaining non-A groups with idmastro 1 or 4 are forced to area 5. This must stay
 		' after the area 4 pass, or the two sets would need to stay disjoint.
