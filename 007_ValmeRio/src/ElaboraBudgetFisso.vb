@@ -218,8 +218,8 @@ Friend Class ElaboraBudgetFisso
 
         MyXl.Application.Visible = False
         Mid(NumeroCampi, 1, 1) = "C"
-        ' The name joins day, month and year of the end date without separators.
-        Dim NomeG As String = "NoteDiDebito" & Day(DataFine.Text) & Month(DataFine.Text) & Year(DataFine.Text) & ".xlsx"
+        ' The name joins the zero-padded day, month and year of the end date without separators.
+        Dim NomeG As String = "NoteDiDebito" & Strings.Format(CDate(DataFine.Text), "ddMMyyyy") & ".xlsx"
         SalvaXls(NomeG)
         Exit Sub
         Resume Next
