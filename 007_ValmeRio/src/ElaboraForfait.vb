@@ -1922,9 +1922,8 @@ ErrorProcess:
 
         MyXl.Application.Visible = False
         Mid$(MyStringa, 1, 1) = "C"
-        ' Day and month are not zero-padded, so different end dates can give the same name: day 1
-        ' of month 12 and day 11 of month 2 both produce "112" before the year.
-        NomeDataGridOutput = "NoteDiDebito" & Day(CDate(DataFine.Text)) & Month(CDate(DataFine.Text)) & Year(CDate(DataFine.Text)) & ".xlsx"
+        ' Day and month are zero-padded, so each end date gives its own file name.
+        NomeDataGridOutput = "NoteDiDebito" & Format(CDate(DataFine.Text), "ddMMyyyy") & ".xlsx"
         SalvaXls(NomeDataGridOutput)
         Exit Sub
 
