@@ -1878,7 +1878,7 @@ ErrorProcess:
 
         On Error Resume Next
         ' Totals go two rows below the pasted block. With 10 grid rows, FR is 18, the totals land
-        ' on row 20, and each formula sums the 11 rows above it (rows 9 to 19).
+        ' on row 20, and each formula sums the 12 rows above it (rows 8 to 19).
         FR = 8 + DataGrid1.Rows.Count
         FR1 = FR + 2
         C = 1  ' Indica la colonna in cui si trovano i dati che si intendo esportare. 
@@ -1909,7 +1909,7 @@ ErrorProcess:
                 .ColorIndex = 44
             End With
         Next C
-        C = FR - 7
+        C = FR - 6
         If IsNt(C) Then C = 2
         MyXl.Application.Cells(FR1, 1).Value = "Totali"
         MyXl.Application.Cells(FR1, 2).Value = "=sum(R[-" & C & "]C:R[-1]C)"
