@@ -138,8 +138,8 @@ Partial Module CreaViewes_14
         sql = sql & vbCrLf & " OR IDCodice ='C.II.5.02.3'"
         sql = sql & vbCrLf & " OR IDCodice ='C.II.5.I.3'"
         sql = sql & vbCrLf & " OR IDCodice ='C.II.5.II.3'))"
-        sql = sql & vbCrLf & " OR NOT Exists (select idcodice from BilancioHq where (idmacroconticoge between 2 and 3) and idcodice = GruppiCogeRiclCee.idcodice  AND (IDMacroContiCoge  between 2 and 3) )"
-        sql = sql & vbCrLf & " OR NOT Exists (select idcodice from BilancioLoco where (idmacroconticoge between 2 and 3) and idcodice = GruppiCogeRiclCee.idcodice  AND (IDMacroContiCoge  between 2 and 3) )"
+        sql = sql & vbCrLf & " OR (NOT Exists (select IdGruppi from BilancioHq where (Id between 2 and 3) and IdGruppi = GruppiCogeRiclCee.idcodice  AND (Id = GruppiCogeRiclCee.IDMacroContiCoge) )"
+        sql = sql & vbCrLf & " AND NOT Exists (select IdGruppi from BilancioLoco where (Id between 2 and 3) and IdGruppi = GruppiCogeRiclCee.idcodice  AND (Id = GruppiCogeRiclCee.IDMacroContiCoge) ))"
         sql = sql & vbCrLf & "  )"
         cn_Synchro.Execute(sql, Missing.Value, )
         On Error GoTo L0
