@@ -167,7 +167,7 @@ Partial Friend Class ChiusuraDebitoriCAuto
                 Euro = rrcd0.Fields("europrelievi").Value - rrcd0.Fields("eurodepositi").Value
                 DValuta = rrcd0.Fields("AValuta").Value - rrcd0.Fields("DValuta").Value
 
-                ChiudiSaldiEuro(C_Progetto, C_Comp, C_Amm, C_Valuta)
+                If Err.Number = 0 Then ChiudiSaldiEuro(C_Progetto, C_Comp, C_Amm, C_Valuta)
 
 
 ProssimoReg:
