@@ -139,7 +139,7 @@ Partial Friend Class ChiusuraDebitoriCAuto
                 importo = (rrcd0("importoprelievi").Value - rrcd0("importodepositi").Value)
                 Euro = (rrcd0("europrelievi").Value - rrcd0("eurodepositi").Value)
                 DValuta = (rrcd0("AValuta").Value - rrcd0("DValuta").Value)
-                ChiudiSaldi(C_Progetto, C_Comp, C_Amm, C_Valuta)
+                If Err.Number = 0 Then ChiudiSaldi(C_Progetto, C_Comp, C_Amm, C_Valuta)
 avanti:
                 ' The bar wraps to 0 instead of passing Maximum: with a step of 30 it shows 30,
                 ' 60, 90, then 0.
