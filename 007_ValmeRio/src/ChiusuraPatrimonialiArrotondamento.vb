@@ -449,11 +449,11 @@ Errore:
 
                     Dim Tasso As Double
                     Tasso = F_TassoInforEuroP(F_ValutaIso(C_Valuta), Month(CDate(DataReg.Text)), Year(CDate(DataReg.Text)))
+                    ' This is the fallback for the rate when IsNt holds for it, before it is scaled.
+                    If IsNt(Tasso) Then Tasso = 1
                     Tasso = Tasso * 100000
 
 
-                    ' This is the fallback for the scaled rate when IsNt holds for it.
-                    If IsNt(Tasso) Then Tasso = 1
                     ' Both the rate and importo are scaled by 100000, so this is importo divided
                     ' by the rate, rounded to cents. For example, importo 0.80 at rate 1.6 gives
                     ' Tasso 160000 and Euro 0.80 * 100000 / 160000 = 0.50.
