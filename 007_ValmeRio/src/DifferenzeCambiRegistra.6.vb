@@ -536,12 +536,12 @@ ErrExit:
 		Err.Clear()
 		Exit Sub
 
-' An error while the statement is being built is logged with the SQL text, and the build restarts
-' from ControllaImplicites.
+' An error while the statement is being built is logged with the SQL text, and the calculation
+' ends, leaving Errore set.
 Errdata:
 		Err.Clear()
 		SalvaInTxtComando(sql)
-		Resume ControllaImplicites
+		Exit Sub
 ErrAggiorna:
 		MsgBox(Err.Description)
 		Resume Next
