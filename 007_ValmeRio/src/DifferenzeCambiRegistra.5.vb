@@ -64,9 +64,13 @@ Partial Friend Class DifferenzeCambiRegistra
 			' later run.
 			If S_Val = 0 Then GoTo Avanti
 			Differenza = DataGrid1.Rows.Item(C_rig).Cells("Diff1").Value
+			On Error Resume Next
+			Err.Clear()
 			If IsNt(Differenza) = False Then Call Aggiorna_LggDC()
+			' A row whose booking failed stays in the work table for a later run.
+			If Err.Number <> 0 Then MsgBox(Err.Description) : GoTo Avanti
 			
-			' The row is removed from the work table whether or not Aggiorna_LggDC ran for it.
+			' The row is removed from the work table once booked, or when there was nothing to book.
 			Sql = "Delete From PartitaDoppiaDiffCambi" & NomePc & "  "
 			Sql = Sql & vbCrLf & " where idtransazione =" & DataGrid1.Rows.Item(C_rig).Cells("idtransazione").Value
 			' From here on, a failure shows its message, and Resume Next at L0 carries on with the
