@@ -17,8 +17,9 @@ Partial Friend Class ChiusurPerFineEs
         sql = " SELECT"
         sql = sql & vbCrLf & " SUM(Euro ) As Saldo"
         sql = sql & vbCrLf & " from " & NomeTabellaArr
-        ' Only rows with a nonzero currency amount count towards the euro total.
+        ' Only ticked rows with a nonzero currency amount count towards the euro total.
         sql = sql & " Where  NOT " & NomeTabellaArr & ".Curr  =0 "
+        sql = sql & " AND " & NomeTabellaArr & ".Sel = 1 "
 
         ' Shown first so the box reads 0.00 if the query fails or the sum is NULL; with no rows,
         ' assigning NULL to Val1 raises an error that Resume Next skips.
