@@ -129,7 +129,7 @@ Partial Friend Class ContabilizzaPdSedeMe
 		Appoggio = Appoggio & vbCrLf & " ImportaDaXlsMe" & NomePc & ".Conto, "
 		Appoggio = Appoggio & vbCrLf & " conti.contoreport + ' ' + conti.NomeConto, "
 		Appoggio = Appoggio & vbCrLf & " ImportaDaXlsMe" & NomePc & ".Badge, "
-		Appoggio = Appoggio & vbCrLf & " B1.Nomesocietà, "
+		Appoggio = Appoggio & vbCrLf & " B1.Nomesocietà AS NomeContatto, "
 		Appoggio = Appoggio & vbCrLf & " ImportaDaXlsMe" & NomePc & ".Description, "
 
 		Appoggio = Appoggio & vbCrLf & " ImportaDaXlsMe" & NomePc & ".Ref_Nr, "
@@ -397,7 +397,7 @@ Etchk_Keys:
 		' Passi becomes the progress step. Example: a Maximum of 10000 and 400 rows give a step of
 		' 25. A single row sets the bar to half, then to full at Prossimo.
 		Passi = Nr_Righe_Griglia
-		If Passi = 1 Then
+		If Passi <= 1 Then
 			ProgressBar1.Value = ProgressBar1.Maximum / 2
 		Else
 			ProgressBar1.Value = (ProgressBar1.Maximum / Passi)
