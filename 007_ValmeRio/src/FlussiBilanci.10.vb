@@ -249,15 +249,15 @@ Partial Module FlussiBilanci
 
         Select Case BitSede
             Case True
-                sql = sql & vbCrLf & " and ( P.IdSedeCompetenza =" & rrcd1.Fields("idsedecompetenza").Value & ")"
-                sql = sql & vbCrLf & " and ( P.IdSedeAmm =" & rrcd1.Fields("idsedeamm").Value & ")"
+                sql = sql & vbCrLf & CondizioneUguale("P.IdSedeCompetenza", rrcd1.Fields("idsedecompetenza").Value)
+                sql = sql & vbCrLf & CondizioneUguale("P.IdSedeAmm", rrcd1.Fields("idsedeamm").Value)
 
             Case Else
         End Select
 
         Select Case BitProject
             Case True
-                sql = sql & vbCrLf & " and ( P.idprogettorendiconto =" & rrcd1.Fields("idprogettorendiconto").Value & ")"
+                sql = sql & vbCrLf & CondizioneUguale("P.idprogettorendiconto", rrcd1.Fields("idprogettorendiconto").Value)
             Case Else
         End Select
 
@@ -266,7 +266,7 @@ Partial Module FlussiBilanci
         ' deve essere riferito alla predefinita dovendo tenere conto che è la somma delle buste se in buste o per pagamenti se in quella 
 
         sql = sql & vbCrLf & " and (   EXISTS"
-        sql = sql & vbCrLf & " (SELECT  numerotransazione FROM  Partitadoppia AS B "
+        sql = sql & vbCrLf & " (SELECT  numerotransazione FROM  " & NomeContabilità & " AS B "
         sql = sql & vbCrLf & "     WHERE"
         sql = sql & vbCrLf & "     B.NumeroTransazione =  P.NumeroTransazione"
         sql = sql & vbCrLf & "     and B.idsede =  P.idsede"
@@ -276,7 +276,7 @@ Partial Module FlussiBilanci
         'metto che almeno un movimento deve averere in conto banca
 
         sql = sql & vbCrLf & " and (   EXISTS"
-        sql = sql & vbCrLf & " (SELECT  numerotransazione FROM  Partitadoppia AS B "
+        sql = sql & vbCrLf & " (SELECT  numerotransazione FROM  " & NomeContabilità & " AS B "
         sql = sql & vbCrLf & "     INNER JOIN Conti C on C.idconto = B.idconto"
         sql = sql & vbCrLf & "     WHERE"
         sql = sql & vbCrLf & "     B.NumeroTransazione =  P.NumeroTransazione"
@@ -293,7 +293,7 @@ Partial Module FlussiBilanci
         ' A single line on an idmastro 1 or 4 account, or on one of the listed accounts, removes
         ' the whole transaction.
         sql = sql & vbCrLf & " and not ( EXISTS"
-        sql = sql & vbCrLf & " (SELECT  numerotransazione FROM  Partitadoppia AS B "
+        sql = sql & vbCrLf & " (SELECT  numerotransazione FROM  " & NomeContabilità & " AS B "
         sql = sql & vbCrLf & "           INNER JOIN Conti C on C.idconto = B.idconto"
         sql = sql & vbCrLf & "           WHERE"
         sql = sql & vbCrLf & "           (B.NumeroTransazione =  P.NumeroTransazione"
@@ -320,13 +320,10 @@ Partial Module FlussiBilanci
         End If
 
         If IsNt(Id_contoDiffCambioP) = False Then
-            ' These two terms test the outer row P, not B. They therefore remove only the
-            ' exchange-difference lines themselves; other lines of the same transaction stay,
-            ' since the bank check already guarantees a matching B row.
-            sql = sql & vbCrLf & "  OR ( P.idconto = " & (Id_contoDiffCambioP()) & ")"
+            sql = sql & vbCrLf & "  OR ( B.idconto = " & (Id_contoDiffCambioP()) & ")"
         End If
         If IsNt(Id_contoDiffCambioA) = False Then
-            sql = sql & vbCrLf & "  OR ( P.idconto = " & (Id_contoDiffCambioA()) & ")"
+            sql = sql & vbCrLf & "  OR ( B.idconto = " & (Id_contoDiffCambioA()) & ")"
         End If
         ' This term closes the OR group opened with the idmastro tests. New optional accounts must
         ' go before it, each as one balanced parenthesised term.

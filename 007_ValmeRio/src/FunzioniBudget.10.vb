@@ -20,17 +20,22 @@ Partial Module FunzioniBudget
 
         CaricaDateReport(C_Progetto)
 
+        Err.Clear()
         If IsLd("Gestione_BudgetTabUn") Then
 
         ElseIf IsLd("Gestione_BudgetReportAndSAL") Then
 
-            ' A non-numeric revision makes CShort fail, and under Resume Next N_revisione then
-            ' keeps its previous value. The first matching form wins, and Gestione_BudgetTabUn
+            ' A non-numeric revision makes CShort fail; the error is shown and no view is
+            ' built. The first matching form wins, and Gestione_BudgetTabUn
             ' leaves N_revisione unchanged.
             N_revisione = CShort(Gestione_BudgetReportAndSAL.Revisions.Text)
         ElseIf IsLd("Gestione_BudgetReportAndSALExtra") Then
             N_revisione = CShort(Gestione_BudgetReportAndSALExtra.Revisions.Text)
 
+        End If
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Sub
         End If
 
         ' When no project is set, the views are built for 10000001, and Id_Progetto is set back to
@@ -259,7 +264,7 @@ ContinuaErrore:
         On Error Resume Next
 
         'cancella la view per sicurezza prima di ricrearla
-        Ssql = "drop view EstraiBudget" + ApriDbSede.NomePc
+        Ssql = "drop view [EstraiBudget" + ApriDbSede.NomePc + "]"
         cn.Execute(Ssql)
 
         Dim N_titoli As Integer = F_ContaTitoli(C_Progetto)
@@ -399,7 +404,6 @@ ContinuaErrore:
         Ssql = Ssql + vbCrLf + Nome_Tabella + ".idValuta, "
         Ssql = Ssql + vbCrLf + Nome_Tabella + ".ContoReport, "
         Ssql = Ssql + vbCrLf + Nome_Tabella + ".NomeConto, "
-        Ssql = Ssql + vbCrLf + Nome_Tabella + ".PContribution,  "
         '10.02.20 Finales
         Ssql = Ssql + vbCrLf + Nome_Tabella + ".idValuta "
 
@@ -434,7 +438,7 @@ ContinuaErrore:
         CaricaDateReport(C_progetto)
         ' Only the drop may fail silently; CREATE VIEW errors are shown to the user.
         On Error Resume Next
-        cn.Execute("DROP VIEW DateReport" + ApriDbSede.NomePc)
+        cn.Execute("DROP VIEW [DateReport" + ApriDbSede.NomePc + "]")
         On Error GoTo ContinuaErrore
         Ssql = " CREATE VIEW [DateReport" + ApriDbSede.NomePc + "] AS ("
 
