@@ -149,10 +149,10 @@ Partial Module FunzioniXlsBudget
         TblInput = TblInput & NomeTabellaBudget & ".ContoReport, "
         TblInput = TblInput & NomeTabellaBudget & ".NomeConto "
         TblInput = TblInput & " ORDER BY "
-        ' Rows are sorted by ContoReport, not by Category. Subtotal starts a new group at every
+        ' Rows are sorted by Category, then by ContoReport. Subtotal starts a new group at every
         ' change in column A, so a category is only totalled once if its accounts are adjacent in
         ' this order.
-        TblInput = TblInput & NomeTabellaBudget & ".ContoReport "
+        TblInput = TblInput & "conti.Category, " & NomeTabellaBudget & ".ContoReport "
 
 
         rrcd30 = New ADODB.Recordset
@@ -330,7 +330,8 @@ Partial Module FunzioniXlsBudget
         Exit Sub
 L0:
         MsgBox(Err.Description)
-        Resume Next
+        If (rrcd30.State And ObjectStateEnum.adStateOpen) <> 0 Then rrcd30.Close()
+        Exit Sub
 
 
     End Sub
