@@ -155,6 +155,7 @@ ErrorHandler:
 
     Exit Sub
 ErrorHandler:
-    Resume Next
+    MsgBox(Err.Description)
+    If (rrcd1.State And ObjectStateEnum.adStateOpen) <> 0 Then rrcd1.CancelUpdate() : rrcd1.Close()
   End Sub
 End Module
