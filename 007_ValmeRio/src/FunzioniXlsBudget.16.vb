@@ -136,8 +136,8 @@ Partial Module FunzioniXlsBudget
 			End With
 			GestisciExcel.MyXl.Application.Selection.Merge()
 
-			GestisciExcel.MyXl.Application.Cells(3, c).Value = "Credit"
-			GestisciExcel.MyXl.Application.Cells(3, c + 1).Value = "Debit"
+			GestisciExcel.MyXl.Application.Cells(3, c).Value = "Debit"
+			GestisciExcel.MyXl.Application.Cells(3, c + 1).Value = "Credit"
 		Next
 		CreaExpJournal(MaxI)
 
@@ -197,6 +197,7 @@ Partial Module FunzioniXlsBudget
 
 		' Data starts at row 7, below the three title rows.
 		GestisciExcel.ExportRsetInXls("A7", sql)
+		r = GestisciExcel.xlSheet.UsedRange.Row + GestisciExcel.xlSheet.UsedRange.Rows.Count - 1
 		' The last column is MaxI*2+9, for example column 15 for three pairs.
 		Stringa = "A1:" & Lettera(MaxI * 2 + 9) & r
 		GestisciExcel.MyXl.ActiveSheet.PageSetup.PrintArea = Stringa
