@@ -185,11 +185,13 @@ Partial Module FunzioniXlsBudget
             End If
             '-------------------------------------------------
             Avanzamento = Avanzamento + Incremento
-            With Gestione_BudgetReportAndSAL.ProgressBar3
-                ' Rounding can push past Maximum, and then the bar starts again from one step.
-                If Avanzamento > .Maximum Then Avanzamento = Incremento
-                .Value = CInt(Avanzamento)
-            End With
+            If IsLd("Gestione_BudgetReportAndSAL") Then
+                With Gestione_BudgetReportAndSAL.ProgressBar3
+                    ' Rounding can push past Maximum, and then the bar starts again from one step.
+                    If Avanzamento > .Maximum Then Avanzamento = Incremento
+                    .Value = CInt(Avanzamento)
+                End With
+            End If
 
         Next
         '----------------------------------------------
@@ -197,7 +199,7 @@ Partial Module FunzioniXlsBudget
         RC.Close()
         RC = Nothing
         '----------------------------------
-        Gestione_BudgetReportAndSAL.ProgressBar3.Visible = False
+        If IsLd("Gestione_BudgetReportAndSAL") Then Gestione_BudgetReportAndSAL.ProgressBar3.Visible = False
         Exit Sub
 EXPIMP0:
         MsgBox(Err.Description)
