@@ -228,6 +228,7 @@ Partial Module FunzioniXlsBudget
         rrcd0.Close()
 ' Reached both after the loop and from errore1.
 exit_err:
+        On Error GoTo errore
         ' Every rate is reset first, so rows whose reporting total is zero end up at 0.
         sql = "Update Journal" & NomePc & " Set TassoCambio =0"
         cn.Execute(sql)
