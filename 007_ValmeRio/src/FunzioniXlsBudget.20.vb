@@ -170,9 +170,8 @@ L0:
             Dim ProrogaData As Date = rs.Fields("IdDateProroga").Value
             If VerificaNomeBudget(NomeBudget) = True Then
 
-                ' From here to the end of the sub every error is skipped silently, including
-                ' errors on later projects, and the L0 message no longer shows.
-                On Error Resume Next
+                ' Errors while preparing or exporting are shown by L0 and the loop continues.
+                On Error GoTo L0
                 PreparaBudgetSerieXls(NomeBudget, C_Progetto, C_Valuta, StartData, ProrogaData)
                 Exp_Budget(NomeBudget, Titolobreve, C_Valuta, C_Progetto)
             End If
