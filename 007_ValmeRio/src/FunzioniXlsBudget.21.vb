@@ -389,13 +389,17 @@ Partial Module FunzioniXlsBudget
         ' 17, followed by Prev and PrevTot. With two years the list ends at PrevTot in column 22,
         ' which is V.
         Sommal = {13, 14, 15, 16, 17, 18, 19, 20, 21, 22} 'imposta le colonne dove effettuare la somma
+        ReDim Preserve Sommal(5 + z1)
+        For x1 = 0 To UBound(Sommal)
+            Sommal(x1) = 13 + x1
+        Next
         MyXl.Application.Visible = True
         MyXl.Application.Cells(1, 1).select()
         If IsNt(N_RigheRset) = False Then
             Dim irow As Integer
             irow = z1 / 2
             Stringa = "A:"
-            Stringa = "A:V"
+            Stringa = "A:" & Lettera(18 + z1)
             MyXl.Application.Range(Stringa).Select()
 
             ' Branch subtotals come first and replace any existing subtotals. Project subtotals
