@@ -184,14 +184,14 @@ Partial Module FunzioniXlsBudget
                 ' The euro yearly figure counts rows of that calendar year dated before DataTemp.
                 sql = sql & vbCrLf & "            AND (Year(P.datatransazione) = " & AnnoCiclo & ") "
                 sql = sql & vbCrLf & "                AND DataTransazione <" & MinoreStringaData(DataTemp)
+                If AnnoCiclo = Year(Today) Then
+                    sql = sql & vbCrLf & "                AND DataTransazione <" & MinoreStringaData(DataEnd)
+                End If
                 sql = sql & vbCrLf & "                AND (NOT EXISTS"
                 sql = sql & vbCrLf & "                        (SELECT IDConto"
                 sql = sql & vbCrLf & "                        FROM   partitadoppia AS B"
                 sql = sql & vbCrLf & "                        WHERE (NumeroTransazione = P.NumeroTransazione) "
                 sql = sql & vbCrLf & "                        AND (IdSede = P.IdSede) "
-                If AnnoCiclo = Year(Today) Then
-                    sql = sql & vbCrLf & "                AND DataTransazione <" & MinoreStringaData(DataEnd)
-                End If
                 sql = sql & vbCrLf & "                        AND "
                 sql = sql & vbCrLf & "                        (IDConto = " & Id_contoChiusuraE()
                 sql = sql & vbCrLf & "                        OR IDConto = " & Id_contoChiusuraP()
@@ -203,9 +203,10 @@ Partial Module FunzioniXlsBudget
                 sql = sql & vbCrLf & " (SELECT SUM(DareRendiconto - AvereRendiconto) AS Spent"
                 sql = sql & vbCrLf & "            FROM   partitadoppia AS P"
                 sql = sql & vbCrLf & "            WHERE (IDConto = ListaCheck" & NomePc & ".IdConto) "
-                ' The currency yearly figure is bounded only by the calendar year, plus the
+                ' The currency yearly figure is bounded by the calendar year and DataTemp, plus the
                 ' DataEnd cut in the current year.
                 sql = sql & vbCrLf & "            AND (Year(P.datatransazione) = " & AnnoCiclo & ") "
+                sql = sql & vbCrLf & "                AND DataTransazione <" & MinoreStringaData(DataTemp)
                 If AnnoCiclo = Year(Today) Then
                     sql = sql & vbCrLf & "                AND DataTransazione <" & MinoreStringaData(DataEnd)
                 End If
@@ -321,10 +322,13 @@ Partial Module FunzioniXlsBudget
         '
 
         ExportRsetInXls("A2", sql)
-        ' These are sheet columns 13 to 21 (M to U). With the select order above, Budget is column
-        ' 13. Adding, removing or moving a selected column, or adding yearly columns, changes
-        ' which values these positions total.
-        Dim NumeroColonne() As Integer = {13, 14, 15, 16, 17, 18, 19, 20, 21}
+        ' These are sheet columns 13 to 18 + nc. With the select order above, Budget is column
+        ' 13. Adding, removing or moving a selected column changes which values these positions
+        ' total.
+        Dim NumeroColonne(5 + nc) As Integer
+        For k As Integer = 0 To 5 + nc
+            NumeroColonne(k) = 13 + k
+        Next
 
 
         MyXl.Application.Visible = True
@@ -333,8 +337,8 @@ Partial Module FunzioniXlsBudget
         If Not IsNt(N_RigheRset) Then
             nNumeroColonne = nc / 2
             Stringa = "A:"
-            ' The subtotal range is fixed at A:U, so columns beyond U are not part of it.
-            Stringa = "A:U"
+            ' The subtotal range runs from A to the last exported column.
+            Stringa = Stringa & Lettera(18 + nc)
             MyXl.Application.Range(Stringa).Select()
 
             ' The Branch totals come first with Replace:=True, clearing older subtotals. The
