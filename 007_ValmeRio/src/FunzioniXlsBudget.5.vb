@@ -219,7 +219,7 @@ Partial Module FunzioniXlsBudget
                     sql = sql & vbCrLf & " Sum( " & Nome_tabella & ".BudgetProposal) AS BudgetRevised "
 
                 Else
-                    sql = sql & vbCrLf & " sum(" & Nome_tabella & ".BudgetProposal) as budgetrevised "
+                    sql = sql & vbCrLf & " sum(" & Nome_tabella & ".BudgetApproved) as budgetrevised "
 
                 End If
 
