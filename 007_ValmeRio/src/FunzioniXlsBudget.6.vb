@@ -49,9 +49,9 @@ Partial Module FunzioniXlsBudget
         sql = sql & vbCrLf & ", OtherRes"
         sql = sql & vbCrLf & ", (Select Sum(DareRendiconto-AvereRendiconto)"
         sql = sql & vbCrLf & "          FROM Partitadoppia PA"
-        ' Takes lines with NrRes of 1 or less. A null NrRes makes the test unknown, so that line
+        ' Takes lines with NrRes below 1. A null NrRes makes the test unknown, so that line
         ' is left out.
-        sql = sql & vbCrLf & "          Where NOT NrRes > 1"
+        sql = sql & vbCrLf & "          Where NOT NrRes >= 1"
         sql = sql & vbCrLf & "          AND (IdConto = ContiRes.idConto)"
         sql = sql & vbCrLf & " and "
         sql = sql & vbCrLf & " DataReport "
