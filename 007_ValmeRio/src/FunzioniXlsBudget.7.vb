@@ -248,7 +248,7 @@ Partial Module FunzioniXlsBudget
                     ' Columns are counted within the selection. The list begins at First Budget
                     ' Approved (8, 9 or 10 as NL adds level columns), so Quantity, Price and text
                     ' columns are not totalled.
-                    Dim arr() As Integer = {8, 9, 10, 11, 12, 13, 14, 15, 16, 17, 18, 19, 21, 22, 23, 24, 25, 26, 27, 28, 29, 31, 32, 33, 34, 35, 36, 38}
+                    Dim arr() As Integer = {8, 9, 10, 11, 12, 13, 14, 15, 16, 17, 18, 19, 20, 21, 22, 23, 24, 25, 26, 27, 28, 29, 30, 31, 32, 33, 34, 35, 36}
 
                     MyXl.Application.Selection.Subtotal(GroupBy:=1, [Function]:=Microsoft.Office.Interop.Excel.XlConsolidationFunction.xlSum, TotalList:=arr, Replace:=True, PageBreaks:=False, SummaryBelowData:=True)
 
