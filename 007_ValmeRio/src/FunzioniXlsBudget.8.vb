@@ -179,8 +179,8 @@ Partial Module FunzioniXlsBudget
             If LCase(NomeContabilità) = "partitadoppiaextra" Then
                 If V_vellalor = False Then
                     ' Row 5 holds the headers and data starts at row 6. With 10 rows the data ends
-                    ' at row 15, and this range reaches row 17.
-                    Stringa = "A5:U" & (N_RigheRset + 7)
+                    ' at row 15, and this range reaches row 15.
+                    Stringa = "A5:U" & (N_RigheRset + 5)
                     MyXl.Application.Range(Stringa).Select()
                     ' GroupBy 2 is Budget Item (column B). Subtotal adds a total row at each
                     ' change of value, so it relies on the ORDER BY starting with
@@ -189,17 +189,17 @@ Partial Module FunzioniXlsBudget
                                    , TotalList:=FunzArray2, Replace:=True, PageBreaks:=False _
                                    , SummaryBelowData:=True)
                 Else
-                    Stringa = "A5:R" & (N_RigheRset + 7)
+                    Stringa = "A5:R" & (N_RigheRset + 5)
                     MyXl.Application.Range(Stringa).Select()
                     MyXl.Application.Selection.Subtotal(GroupBy:=2, [Function]:=Excel.XlConsolidationFunction.xlSum, TotalList:=FunzArray1, Replace:=True, PageBreaks:=False, SummaryBelowData:=True)
                 End If
             Else
                 If V_vellalor = False Then
-                    Stringa = "A5:R" & (N_RigheRset + 7)
+                    Stringa = "A5:R" & (N_RigheRset + 5)
                     MyXl.Application.Range(Stringa).Select()
                     MyXl.Application.Selection.Subtotal(GroupBy:=2, [Function]:=Excel.XlConsolidationFunction.xlSum, TotalList:=FunzArray3, Replace:=True, PageBreaks:=False, SummaryBelowData:=True)
                 Else
-                    Stringa = "A5:O" & (N_RigheRset + 7)
+                    Stringa = "A5:O" & (N_RigheRset + 5)
                     MyXl.Application.Range(Stringa).Select()
                     MyXl.Application.Selection.Subtotal(GroupBy:=2, [Function]:=Excel.XlConsolidationFunction.xlSum, TotalList:=FunzArray, Replace:=True, PageBreaks:=False, SummaryBelowData:=True)
                 End If
@@ -319,7 +319,7 @@ Partial Module FunzioniXlsBudget
         sql = sql & vbCrLf & " And "
         sql = sql & vbCrLf & " (" & NomeContabilità & ".IdProgetto=" & Id_Progetto
         If S_Unione = True Then
-            sql = sql & StringaUnioneConti
+            sql = sql & Stringa_UnioneP
         End If
         sql = sql & " )))"
         sql = sql & vbCrLf & " and (NOT EXISTS"
@@ -349,8 +349,8 @@ Partial Module FunzioniXlsBudget
         If V_vellalor = False Then
             ExportRsetInXls("A6", sql)
             If LCase(NomeContabilità) = "partitadoppiaextra" Then
-                MyXl.Application.Cells(5, 13).Value = "B Line Origin"
-                MyXl.Application.Cells(5, 14).Value = "Project Origin"
+                MyXl.Application.Cells(5, 14).Value = "B Line Origin"
+                MyXl.Application.Cells(5, 15).Value = "Project Origin"
             End If
 
             ' On this sheet Amount is column 11 (K) and Converted 12 (L), because NrRes, NrPr,
