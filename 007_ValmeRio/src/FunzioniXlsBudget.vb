@@ -106,8 +106,8 @@ Partial Module FunzioniXlsBudget
         ' Two elements, indices 0 and 1, naming the columns of the selection that get sums.
         ReDim Campidaprint(1)
 
-        Campidaprint(0) = 5
-        Campidaprint(1) = 6
+        Campidaprint(0) = 4
+        Campidaprint(1) = 5
 
         GestisciExcel.MyXl.Application.Visible = True
         GestisciExcel.MyXl.Application.Cells(1, 1).select()
