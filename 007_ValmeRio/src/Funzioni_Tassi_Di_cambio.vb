@@ -461,9 +461,8 @@ errori:
                     F_TassoIsoUn = 1
                 Else
 
-                    ' Both rates come from TassoInforEuro; only the usd exemption differs from
-                    ' F_TassoIso.
-                    F_TassoIsoUn = TassoInforEuro(idValutaP, DataMov)
+                    ' Both rates come from TassoUn, the series in which usd is fixed at 1.
+                    F_TassoIsoUn = TassoUn(idValutaP, DataMov)
 
                 End If
                 F_TassoIsoUn = Math.Round(1 / F_TassoIsoUn, 6)
@@ -472,7 +471,7 @@ errori:
                 Dim tasso_z As Double = 1
 
 
-                tasso_z = TassoInforEuro(F_ValutaIso(C_Valuta), DataMov)
+                tasso_z = TassoUn(F_ValutaIso(C_Valuta), DataMov)
 
 
 
@@ -987,9 +986,11 @@ errori:
 
                     rrcd10.Open(TblOutput, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
                     If rrcd10.EOF = True Then
-                        ' A currency with no report dates in range leaves the whole run through
-                        ' uscita, so later currencies and projects are not processed.
-                        GoTo uscita
+                        ' A currency with no report dates in range is skipped, and the run goes
+                        ' on with the next currency.
+                        rrcd10.Close()
+                        rrcd2.MoveNext()
+                        Continue Do
                     End If
                     ' The cursor restarts at the project start for each currency.
                     Inizio = CDate(rrcd3.Fields("IdDateStart").Value)
@@ -1070,10 +1071,19 @@ errori:
                                     Id1DataFine = DateSerial(Year(rrcd1.Fields("Inizio").Value), Month(rrcd1.Fields("Inizio").Value), Day(rrcd1.Fields("Inizio").Value) - 1)
 
                                     Select Case Id1DataFine
-                                        ' The next row starts the day after the report date, so no
-                                        ' row is added and the cursor jumps past that row.
+                                        ' The next row starts the day after the report date, so a
+                                        ' row covers the cursor up to the report date.
                                         Case IdDataFine
-                                            Inizio = rrcd1.Fields("Fine").Value + 1
+                                            rrcd1.AddNew()
+                                            rrcd1.Fields("Fine").Value = IdDataFine
+                                            rrcd1.Fields("Inizio").Value = Inizio
+                                            rrcd1.Fields("idprogetto").Value = C_Progetto
+                                            rrcd1.Fields("TassoCalcolato").Value = 0
+                                            rrcd1.Fields("Tasso").Value = 1
+                                            rrcd1.Fields("idsede").Value = Sede_progetto(C_Progetto)
+                                            rrcd1.Fields("IdValuta").Value = rrcd2.Fields("id").Value
+                                            Cn_rcd1Update(rrcd1)
+                                            Inizio = DateSerial(Year(IdDataFine), Month(IdDataFine), Day(IdDataFine) + 1)
                                         Case Else
                                             ' Fills the gap before the next row. Example: cursor 1
                                             ' Jan and a next row starting 1 Mar adds a row from 1
