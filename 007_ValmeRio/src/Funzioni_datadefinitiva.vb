@@ -626,6 +626,7 @@ Module Funzioni_datadefinitiva
             DataE = DateSerial(Year(DataE), Month(DataE), Day(DataE) + 1)
             If CDate(iddate) < DataE Then
                 DataDefinitivaProgetto = False
+                Exit Function
             End If
         End If
         DataDefinitivaProgetto = True
