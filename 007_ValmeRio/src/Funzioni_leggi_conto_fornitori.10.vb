@@ -11,17 +11,23 @@ Partial Module Funzioni_leggi_conto_fornitori
         sql = "select * from tabellariba where id = 7"
 
         ' The keyset cursor with a pessimistic lock lets this row be changed and written back
-        ' through the recordset. This function has no error handler, so a missing row 7, a failed
-        ' open or a failed update goes to the caller.
+        ' through the recordset. A missing row 7, a failed open or a failed update still goes to
+        ' the caller.
         rs.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
-        ' The counter is raised and saved before it is read, so the caller gets the new value. For
-        ' example, a stored 41 becomes 42, and 42 is returned.
-        rs!Valore = rs!Valore + 1
-        rs.Update()
+        Try
+            ' The counter is raised and saved before it is read, so the caller gets the new value. For
+            ' example, a stored 41 becomes 42, and 42 is returned.
+            rs!Valore = rs!Valore + 1
+            rs.Update()
 
-        F_NumeroDistAntF = rs!Valore
-        rs.Close()
+            F_NumeroDistAntF = rs!Valore
+        Catch
+            If rs.EditMode <> ADODB.EditModeEnum.adEditNone Then rs.CancelUpdate()
+            Throw
+        Finally
+            rs.Close()
+        End Try
         rs = Nothing
     End Function
 
