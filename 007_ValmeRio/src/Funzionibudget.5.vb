@@ -535,7 +535,7 @@ Errore:
         End If
 
         If IsNothing.IsNt(Id_ContoCreditiDonorLoco()) = False Then
-            ssq = ssq & " or"
+            ssq = ssq & " and not "
             ssq = ssq & " z.idconto = " & Id_ContoCreditiDonorLoco()
         End If
         If IsNothing.IsNt(Id_ContoCreditiTerziMM()) = False Then
