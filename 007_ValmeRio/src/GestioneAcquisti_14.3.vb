@@ -136,6 +136,9 @@ Partial Friend Class GestioneAcquisti_14
                 .Fields("DataReport").Value = DataReport.Text
                 .Fields("idconto").Value = C_Conto
                 .Fields("IdGruppo").Value = Funzioni_base.Conto_Collegato(.Fields("idconto").Value)
+                If ValutaIdeale.F_UsaBadge(.Fields("idconto").Value) = True Then
+                    .Fields("Badge").Value = VariabiliComuni.N_Badge
+                End If
                 .Fields("idContatto").Value = C_Contatto
                 .Fields("IdValuta").Value = C_Valuta
                 If C_Valuta > 1001 Then
@@ -291,12 +294,13 @@ Partial Friend Class GestioneAcquisti_14
 
         Me.Cursor = Cursors.AppStarting
         Errore_Dati = False
-        ' This check sets Errore_Dati but, unlike the next ones, does not leave the method.
+        ' This check sets Errore_Dati and, like the next ones, leaves the method.
         If Not IsNothing.IsNt((Acconti.Text)) And IsNothing.IsNt(C_contoCp) Then
             MsgBox(ModuleTraduzioni.S_MancaConto())
             Errore_Dati = True
             Me.Cursor = Cursors.Default
             DCBItemB.Focus()
+            Exit Sub
         End If
 
 
