@@ -350,6 +350,11 @@ Partial Class GestioneAcquisti_14
 		If IsNt(Acconti1.Text) Then
 			Acconti1.Text = 0
 		End If
+		If IsNumeric(Acconti2.Text) Then
+			Acconti2.Text = FormatNumber(Acconti2.Text, 2)
+		Else
+			Acconti2.Text = 0
+		End If
 		' Adding 0 makes VB convert each text to a number, so + and - do arithmetic instead of
 		' joining strings. The net is amount minus Acconti1 plus Acconti2, for example 100,00 -
 		' 20,00 + 5,00 = 85,00, and -1 uses the regional default for decimal places.
