@@ -35,9 +35,11 @@ Partial Class GestioneAcquisti_14
 
         Totdare1 = 0
 
-        ' The amount credited to the contact is the deposit plus the extra deposit, which balances
-        ' the debit rows posted below. For example, Eurodepositi 100 and Acconti2 20 give 120.
-        TotaleNetto = CDbl(Eurodepositi.Text) + CDbl(0) + (CDbl(Acconti2.Text) + CDbl(0))
+        ' The amount credited to the contact is the deposit plus the extra deposit when it has an
+        ' account, which balances the debit rows posted below. For example, Eurodepositi 100 and
+        ' Acconti2 20 give 120.
+        TotaleNetto = CDbl(Eurodepositi.Text) + CDbl(0)
+        If Not IsNt(Acconti2.Text) And Not IsNt(C_contoCp2) Then TotaleNetto = TotaleNetto + CDbl(Acconti2.Text)
 
         'Trattamento registrazione emolumento netto
         A_Iva = CDbl(Eurodepositi.Text) + CDbl(0)
@@ -83,7 +85,7 @@ Partial Class GestioneAcquisti_14
         AggiornaProgressivoPrimaNota(iii)
         NumeroTransazione.Text = iii
 500:
-        On Error Resume Next
+        On Error GoTo GestioneErrore
         ' The recordset is used only to append rows with AddNew. The rows the query returns are
         ' never read.
         TblOutput = "select * from PartitaDoppia where idtransazione=0"
@@ -164,7 +166,7 @@ Partial Class GestioneAcquisti_14
             .Fields("NumeroTransazione").Value = iii
             .Fields("idprogettorendiconto").Value = Cd_Progetto
 
-            On Error Resume Next
+            On Error GoTo GestioneErrore
             rrcd4.Fields("DValuta").Value = 0
             rrcd4.Fields("AValuta").Value = 0
             ' For 1001 only, the euro amounts are copied into the original-currency fields, so the
@@ -525,7 +527,7 @@ Acquisti:
                 .Fields("NumeroTransazione").Value = iii
                 .Fields("idprogettorendiconto").Value = Cd_Progetto
 
-                On Error Resume Next
+                On Error GoTo GestioneErrore
                 rrcd4.Fields("DValuta").Value = 0
                 rrcd4.Fields("AValuta").Value = 0
                 If rrcd4.Fields("IdValuta").Value = 1001 Then
@@ -699,7 +701,7 @@ Acquisti:
                 .Fields("IdValuta").Value = C_Valuta
                 .Fields("NumeroTransazione").Value = iii
                 .Fields("idprogettorendiconto").Value = Cd_Progetto
-                On Error Resume Next
+                On Error GoTo GestioneErrore
                 rrcd4.Fields("DValuta").Value = 0
                 rrcd4.Fields("AValuta").Value = 0
                 If rrcd4.Fields("IdValuta").Value = 1001 Then
@@ -735,6 +737,7 @@ Acquisti2:
         Close_rrcd()
         Exit Sub
 
+GestioneErrore:
         MsgBox(Err.Description)
         Resume Errore
     End Sub
