@@ -243,7 +243,7 @@ Partial Friend Class GestioneAcquisti_14
 		
 		
 		If Not IsNothing.IsNt(Cd_conto) Then
-			DCBItemBLine.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", Cd_conto)
+			DCBItemBLine.Text = CaricaValore("conti", IIf(Option10.Checked, "ContoReport + ' ' + NomeConto", "nomeconto + ' ' + contoreport"), "idconto", Cd_conto)
 		End If
 		
 		
