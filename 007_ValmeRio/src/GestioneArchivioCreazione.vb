@@ -30,7 +30,7 @@ Module GestioneArchivioCreazione
         Sp_CreaTabelle(DoveFinisceConnStr)
         AggiungiClusteredSynchro()
         ' From here on, a failure goes to Erfine, which can show a message, and no longer to
-        ' ErrDb, which exits silently.
+        ' ErrDb, which reports the failure and exits.
         On Error GoTo Erfine
         sql = ""
         ' The procedure builds one batch with a "SET IDENTITY_INSERT <schema>.<table> OFF"
@@ -51,8 +51,9 @@ Module GestioneArchivioCreazione
         sql = sql & vbCrLf & "EXEC sp_executesql @cmd"
         sql = sql & vbCrLf & "End"
         ' cn_Synchro is open on the archive here, so the procedure is created in the archive
-        ' and not on the server's default database. CREATE PROCEDURE raises an error if the
-        ' procedure already exists, and that error lands in Erfine.
+        ' and not on the server's default database. Any existing copy of the procedure is
+        ' dropped first, so running again on the same archive does not fail.
+        cn_Synchro.Execute("IF OBJECT_ID('SpegniIdInsert', 'P') IS NOT NULL DROP PROCEDURE SpegniIdInsert")
         cn_Synchro.Execute(sql)
         cn_Synchro.Execute("SpegniIdInsert")
         AzzeraII()
@@ -67,8 +68,8 @@ Module GestioneArchivioCreazione
         sql = "select * from link_programma "
         sql = sql & " where "
         ' Single quotes are doubled so a name with an apostrophe stays one string literal.
-        ' LIKE still treats any % or _ in the name as a wildcard.
-        sql = sql & " dbname like '" & Replace(NomeArchivio, "'", "''") & "' "
+        ' The name is compared exactly, so % or _ in the name match only themselves.
+        sql = sql & " dbname = '" & Replace(NomeArchivio, "'", "''") & "' "
         On Error GoTo ErrDb
         cn_temp.Close()
         ' The company register lives in the cogedatiazienda database, not in the archive.
@@ -93,8 +94,10 @@ Module GestioneArchivioCreazione
         rrcd1.Close()
         cn_temp.Close()
         Exit Sub
-' Any failure under this handler closes cn_temp and ends without a message.
+' Any failure under this handler is shown, sets ErrArchivia, closes cn_temp and ends.
 ErrDb:
+        ErrArchivia = True
+        MsgBox(Err.Description)
         cn_temp.Close()
         Exit Sub
 Erfine:
@@ -106,10 +109,12 @@ Erfine:
     End Sub
     ''' <summary>
     ''' Creates the database named by the module-level NomeArchivio, then applies the options
-    ''' for the server version in VerSql to Nome_Db. A VerSql other than "2008", "2016", "2019"
+    ''' for the server version in VerSql to that database. A VerSql other than "2008", "2016", "2019"
     ''' or "2022" applies no options. Any error jumps to no_crea_db and ends without a message.
     ''' </summary>
     Public Sub CreaDBArchivio()
+        ' Inside this sub Nome_Db names the archive, so the options below go to the new database.
+        Dim Nome_Db As String = NomeArchivio
         On Error GoTo no_crea_db
         EseguiSqlCommTmp("sp_configure 'query timeout',0 RECONFIGURE")
         ' IF NOT EXISTS lets this run again on an existing database without failing. The file
