@@ -18,14 +18,15 @@ Partial Module GestioneBilanci
         If IsNt(IsoValuta) Then Exit Sub
 
         ' The handler is armed before the drop, so a failing drop (for instance when the view does
-        ' not exist yet) still lets the create run. Every later error is also skipped, so the
-        ' caller gets no signal when the view is not rebuilt.
+        ' not exist yet) still lets the create run. The handler is then disarmed, so every later
+        ' error reaches the caller.
         On Error GoTo PROBLEMI
 
         Dim SQLString As String
 
         SQLString = "drop view EstrazioneBilancioRpt "
         EseguiSqlComm(SQLString)
+        On Error GoTo 0
 
         SQLString = "Create view EstrazioneBilancioRpt as ("
         ' incollo il pd c ed elimino il group by non uso i conti aperture ed entrambe le chiusure per gestirle dopo , in alto uso solo il filtro numerotransazione
@@ -468,9 +469,9 @@ Partial Module GestioneBilanci
         ' Closes the parenthesis opened in "Create view ... as (".
         SQLString = SQLString & vbCrLf & " ) "
 
-        On Error GoTo PROBLEMI
+        On Error GoTo 0
 
-        EseguiSqlComm(SQLString)
+        cn.Execute(SQLString)
         Exit Sub
 
 PROBLEMI:
