@@ -369,10 +369,10 @@ Partial Module GestioneBilanci
         ' Closes the parenthesis opened by "as (".
         ssql = ssql & vbCrLf & " ) "
 
-        ' Under Resume Next, a failed create leaves no view, because the old one was already
-        ' dropped. The caller receives no error either way.
-        On Error GoTo Errore
-        EseguiSqlComm(ssql)
+        ' A failed create leaves no view, because the old one was already dropped, so its error
+        ' is passed on to the caller.
+        On Error GoTo 0
+        cn.Execute(ssql)
         Exit Sub
 Errore:
         Resume Next
