@@ -22,7 +22,7 @@ Partial Module GestioneBilanci
             Exit Sub
         End If
 
-        ' From here on, any runtime error jumps to Errore, which resumes at the next statement. A
+        ' Until the create, any runtime error jumps to Errore, which resumes at the next statement. A
         ' failed drop therefore still lets the create run.
         On Error GoTo Errore
 
@@ -391,7 +391,7 @@ Partial Module GestioneBilanci
         Sql = Sql & vbCrLf & " EGCR.Conto, "
         Sql = Sql & vbCrLf & " GruppiCogeRiclCee.Conto, "
         Sql = Sql & vbCrLf & " gruppicoge.Gruppi, "
-        Sql = Sql & vbCrLf & " gruppicoge.CDir, "
+
         Sql = Sql & vbCrLf & " gruppicoge.Sottogruppi, "
         Sql = Sql & vbCrLf & " gruppicoge.BudgetItem, "
         Sql = Sql & vbCrLf & " gruppicoge.Dettagli "
@@ -570,14 +570,14 @@ Partial Module GestioneBilanci
         ' This closes the parenthesis opened after "as" in the CREATE VIEW statement.
         Sql = Sql & vbCrLf & " ) "
 
-        On Error GoTo Errore
+        On Error GoTo 0
 
-        EseguiSqlComm(Sql)
+        cn.Execute(Sql)
 
         Exit Sub
 Errore:
-        ' Every error, including a failed create, continues at the next statement. Execution then
-        ' reaches End Sub without reporting the error, and the view may be missing.
+        ' Every error before the create continues at the next statement. A failed create is not
+        ' handled here and reaches the caller.
         Resume Next
 
     End Sub
