@@ -23,7 +23,7 @@ Partial Module GestioneBilanci
         Escluso = False
         ' The same ledger table is used as P in the main query and as B in the EXISTS subqueries.
         If IsNothing.IsNt(NomeContabilità) Then NomeContabilità = "Partitadoppia"
-        If Check1 = True Then Escluso = True
+        If Check1 = 1 Then Escluso = True
         ' The view is a UNION of two SELECTs, 'Debiti' and then 'Crediti'. UNION matches columns
         ' by position, so every optional column must be added to both halves in the same order and
         ' under the same conditions.
