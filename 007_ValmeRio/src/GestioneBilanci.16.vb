@@ -536,15 +536,15 @@ Partial Module GestioneBilanci
         ' This closes the parenthesis opened after "as (".
         MSG = MSG & vbCrLf & " ) "
 
-        On Error GoTo errore
+        On Error GoTo 0
 
         ' The view exists only if this statement succeeds; the DROP above has already run.
-        EseguiSqlComm(MSG)
+        cn.Execute(MSG)
 
         Exit Sub
 errore:
-        ' Any failing statement is skipped and execution continues, so errors never reach the
-        ' caller. If the CREATE fails, the view stays dropped and the sub still returns normally.
+        ' Any failing statement before the CREATE is skipped and execution continues. If the
+        ' CREATE fails, the view stays dropped and the error reaches the caller.
         Resume Next
 
     End Sub
