@@ -23,7 +23,7 @@ Partial Module GestioneBilanci
             Exit Sub
         End If
 
-        ' Any error from here on resumes at the next statement. On the first run the drop fails
+        ' Any error before the final create resumes at the next statement. On the first run the drop fails
         ' because the view does not exist yet, and the build still goes on to create it.
         On Error GoTo chiudi
         Dim StringaSql As String
@@ -601,12 +601,12 @@ Partial Module GestioneBilanci
         ' This closes the parenthesis opened by "Create view ... as (".
         StringaSql += vbCrLf & " ) "
 
-        On Error GoTo chiudi
-        EseguiSqlComm(StringaSql)
+        On Error GoTo 0
+        cn.Execute(StringaSql)
 
         Exit Sub
-' An error in the final create is also resumed past, so the method returns normally even when no
-' view was built.
+' Errors before the final create are resumed past. An error in the final create reaches the
+' caller.
 chiudi:
         Resume Next
     End Sub
