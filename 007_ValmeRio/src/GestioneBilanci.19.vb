@@ -26,7 +26,7 @@ Partial Module GestioneBilanci
 
 
 
-        ' From here on any error resumes at the next statement, so a failed DROP, such as when the
+        ' Until the CREATE any error resumes at the next statement, so a failed DROP, such as when the
         ' view does not exist yet, does not stop the CREATE.
         On Error GoTo Errore
 
@@ -348,10 +348,9 @@ Partial Module GestioneBilanci
         Stringa = Stringa & vbCrLf & " ) "
 
 
-        On Error GoTo Errore
-        ' Errors still resume at the next statement, so callers get no signal if the view was not
-        ' created.
-        EseguiSqlComm(Stringa)
+        On Error GoTo 0
+        ' Errors from the CREATE reach the caller, so a view that was not created is signalled.
+        cn.Execute(Stringa)
         Exit Sub
 
 Errore:
