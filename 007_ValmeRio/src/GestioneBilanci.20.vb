@@ -30,6 +30,7 @@ Partial Module GestioneBilanci
         ' is nothing to drop, the error goes to Errore, which resumes at the next line.
         Condizione = "drop view EstrazioneBilancioRpt "
         EseguiSqlComm(Condizione)
+        On Error GoTo 0
 
         Escluso = False
         If Check1 = 1 Then Escluso = True
@@ -366,12 +367,12 @@ Partial Module GestioneBilanci
         ' Closes the parenthesis opened after "Create view EstrazioneBilancioRpt as".
         NomeSqlcomm = NomeSqlcomm & vbCrLf & " ) "
 
-        On Error GoTo Errore
-        EseguiSqlComm(NomeSqlcomm)
+        On Error GoTo 0
+        cn.Execute(NomeSqlcomm)
 
         Exit Sub
-' Every error in this method resumes at the following statement. The method therefore returns
-' normally whether or not the view was created.
+' Only an error from the drop comes here, and it resumes at the following statement. Errors
+' after the drop are raised to the caller.
 Errore:
         Resume Next
     End Sub
