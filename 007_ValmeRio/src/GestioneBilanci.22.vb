@@ -236,9 +236,9 @@ Partial Module GestioneBilanci
         End If
         ' UNION needs the same number and order of columns in all three parts. Each optional
         ' column (idprogettorendiconto, idsedecompetenza, Id_Sede, Donor, IdStato) must be added
-        ' under the same condition and in the same place in each part. UNION also merges rows that
+        ' under the same condition and in the same place in each part. UNION ALL keeps rows that
         ' come out identical in every column.
-        Daa = Daa & vbCrLf & " UNION "
+        Daa = Daa & vbCrLf & " UNION ALL "
         Daa = Daa & "SELECT   TOP (100) PERCENT "
         Daa = Daa & vbCrLf & "'" & Replace(IsoValuta, "'", "''") & "' as IsoValuta , "
         Daa = Daa & vbCrLf & "'" & DataIni & "' as Inizio , "
@@ -414,7 +414,7 @@ Partial Module GestioneBilanci
         If IsNt(C_Sede) = False Then
             Daa = Daa & vbCrLf & ", P.idsedecompetenza"
         End If
-        Daa = Daa & vbCrLf & "  UNION "
+        Daa = Daa & vbCrLf & "  UNION ALL "
         Daa = Daa & "SELECT  TOP (100) PERCENT "
         Daa = Daa & vbCrLf & "'" & Replace(IsoValuta, "'", "''") & "' as IsoValuta , "
         Daa = Daa & vbCrLf & "'" & DataIni & "' as Inizio , "
@@ -589,12 +589,12 @@ Partial Module GestioneBilanci
             Daa = Daa & vbCrLf & ", P.idsedecompetenza"
         End If
         Daa = Daa & vbCrLf & " ) "
-        On Error GoTo ERR_lAB
-        EseguiSqlComm(Daa)
+        On Error GoTo 0
+        cn.Execute(Daa)
         Exit Sub
 ERR_lAB:
-        ' Every error in this Sub resumes at the next statement. If the create fails after the
-        ' drop succeeded, no view is left, and the caller gets no error either way.
+        ' Errors before the create resume at the next statement. An error from the create itself
+        ' is passed on to the caller.
         Resume Next
     End Sub
 
