@@ -64,8 +64,8 @@ Partial Module GestioneBilanci
         Sql = Sql & vbCrLf & "        ON conti.IdGruppoCoge = gruppicoge.IDGruppo "
         ' NomeContabilità is inserted as a table name, exactly as it stands.
         Sql = Sql & vbCrLf & "        INNER JOIN " & NomeContabilità & " AS P " & " ON " & " conti.IdConto = " & " P.IDConto "
-        ' A project linked to several areas gives one group per area. A project with no area gives
-        ' a null IdAreaBil.
+        ' Without an area filter, a project linked to several areas gives one group per area. A
+        ' project with no area gives a null IdAreaBil.
         Sql = Sql & vbCrLf & "        LEFT JOIN " & " AreaBilProgetti "
         Sql = Sql & vbCrLf & "        ON " & " P.idprogettorendiconto" & " = " & "AreaBilProgetti.Idprogetto"
         Sql = Sql & vbCrLf & "        LEFT JOIN " & " AreeBilanci " & "ON AreaBilProgetti.IdAreaBil = AreeBilanci.IdAreaBil "
@@ -214,8 +214,8 @@ Partial Module GestioneBilanci
 
         'ONG
 
-        Sql = Sql & vbCrLf & " UNION SELECT  TOP (100) PERCENT "
-        ' The three SELECTs are joined by UNION, so each must produce the same columns in the same
+        Sql = Sql & vbCrLf & " UNION ALL SELECT  TOP (100) PERCENT "
+        ' The three SELECTs are joined by UNION ALL, so each must produce the same columns in the same
         ' order. A column added to one must be added to the other two at the same position.
         Sql = Sql & vbCrLf & "'" & Replace(IsoValuta, "'", "''") & "' as IsoValuta , "
         Sql = Sql & vbCrLf & "'" & DataIni & "' as Inizio , "
@@ -381,7 +381,7 @@ Partial Module GestioneBilanci
 
         '------------------------------------------------------------------------------------------------
 
-        Sql = Sql & vbCrLf & "  UNION SELECT  TOP (100) PERCENT "
+        Sql = Sql & vbCrLf & "  UNION ALL SELECT  TOP (100) PERCENT "
         Sql = Sql & vbCrLf & "'" & Replace(IsoValuta, "'", "''") & "' as IsoValuta , "
         Sql = Sql & vbCrLf & "'" & DataIni & "' as Inizio , "
         Sql = Sql & vbCrLf & "'" & DataFin & "' as Fine , "
