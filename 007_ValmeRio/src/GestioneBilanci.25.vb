@@ -27,6 +27,7 @@ Partial Module GestioneBilanci
         ' All filter values are baked into the view text as literals.
         sqlDrop = "drop view EstrazioneBilancioRpt "
         EseguiSqlComm(sqlDrop)
+        On Error GoTo 0
 
         ' Escluso is reset on every call, so a value from an earlier call never carries over.
         Escluso = False
@@ -250,9 +251,9 @@ Partial Module GestioneBilanci
         ' Groups whose movements net to exactly zero are left out of the view.
         Sql = Sql + vbCrLf + " having Sum(eurodepositi-EuroPrelievi) <> 0 "
 
-        ' UNION, not UNION ALL, removes rows that match in every column. Two branches that yield
-        ' the same grouping keys and the same Saldo therefore show up as a single row.
-        Sql = Sql + vbCrLf + " UNION SELECT  TOP (100) PERCENT "
+        ' UNION ALL keeps rows that match in every column. Two branches that yield the same
+        ' grouping keys and the same Saldo therefore both show up.
+        Sql = Sql + vbCrLf + " UNION ALL SELECT  TOP (100) PERCENT "
         Sql = Sql + vbCrLf + "'" + Replace(IsoValuta, "'", "''") + "' as IsoValuta , "
         Sql = Sql + vbCrLf + "'" & DataIni & "' as Inizio , "
         Sql = Sql + vbCrLf + "'" & DataFin & "' as Fine , "
@@ -439,7 +440,7 @@ Partial Module GestioneBilanci
         Sql = Sql + vbCrLf + ", gruppicogericlcee.idgroup, gruppicogericlcee.conto"
         Sql = Sql + vbCrLf + " having Sum(eurodepositi-EuroPrelievi) <> 0 "
 
-        Sql = Sql + vbCrLf + "  UNION SELECT  TOP (100) PERCENT "
+        Sql = Sql + vbCrLf + "  UNION ALL SELECT  TOP (100) PERCENT "
         Sql = Sql + vbCrLf + "'" + Replace(IsoValuta, "'", "''") + "' as IsoValuta , "
         Sql = Sql + vbCrLf + "'" & DataIni & "' as Inizio , "
         Sql = Sql + vbCrLf + "'" & DataFin & "' as Fine , "
@@ -623,10 +624,10 @@ Partial Module GestioneBilanci
         ' Closes the parenthesis opened after "as" in the CREATE VIEW.
         Sql = Sql + vbCrLf + " ) "
 
-        On Error GoTo errore
-        ' If creation fails, the handler resumes at Exit Sub and the caller gets no error. If the
-        ' drop above succeeded, no view is left behind.
-        EseguiSqlComm(Sql)
+        On Error GoTo 0
+        ' If creation fails, the error is raised to the caller. If the drop above succeeded, no
+        ' view is left behind.
+        cn.Execute(Sql)
         Exit Sub
 errore:
         Resume Next
