@@ -21,14 +21,14 @@ Partial Module GestioneBilanci
         rs1.Open(Sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic, -1)
         ' A missing row and a null Tasso are handled the same way: both fall back to the yearly
         ' average.
-        If rs1.EOF Or IsNothing.IsNt(rs1.Fields("Tasso").Value) Then
+        If rs1.EOF OrElse IsNothing.IsNt(rs1.Fields("Tasso").Value) Then
             rs1.Close()
             sql = "Select "
             ' An aggregate without GROUP BY always returns one row. Media is null when the year
             ' has no rates, which is why the null check below is needed.
             sql = sql & vbCrLf & " AVG(Tasso) AS Media"
             sql = sql & vbCrLf & " FROM Cambistati where"
-            sql = sql & vbCrLf & " idValuta  = '" & Replace(Valuta, "'", "''") & "'"
+            sql = sql & vbCrLf & " idValuta IN (SELECT id FROM valuteloco WHERE descrizione = '" & Replace(Valuta, "'", "''") & "')"
             sql = sql & vbCrLf & " and year(Inizio) =  " & Anno
             rs1.Open(Sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic, -1)
             If Not rs1.EOF And Not rs1.BOF Then
@@ -69,7 +69,7 @@ Partial Module GestioneBilanci
         sql = sql & Anno & ")"
         rs1.Open(Sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic, -1)
         ' A missing row and a null Tasso both fall back to the year's average.
-        If rs1.EOF Or IsNothing.IsNt(rs1.Fields("Tasso").Value) Then
+        If rs1.EOF OrElse IsNothing.IsNt(rs1.Fields("Tasso").Value) Then
             rs1.Close()
             sql = "Select "
             sql = sql & vbCrLf & " AVG(Tasso) AS Media"
@@ -251,7 +251,7 @@ Partial Module GestioneBilanci
         Dim DataPrimaInizio As Date
         Dim trovato As Boolean
         trovato = False
-        trovato = TrovaVIEW("MastriAccesValuta")
+        trovato = TrovaVIEW("MastriAccesValute")
         sql = "drop view MastriAccesValute"
         EseguiSqlComm(sql)
         sql = " CREATE VIEW [MastriAccesValute] AS "
