@@ -16,6 +16,7 @@ Partial Module GestioneBilanci
 
         sql = "drop view BilancioStato"
         EseguiSqlComm(sql)
+        On Error GoTo 0
 
         sql = " CREATE VIEW [BilancioStato] AS "
 
@@ -120,7 +121,7 @@ Partial Module GestioneBilanci
         sql += vbCrLf & " gruppicoge.BudgetItem, "
         sql += vbCrLf & " ClassificazioneBilancio_Stati.IdStato"
 
-        EseguiSqlComm(sql)
+        cn.Execute(sql)
         ' Linked tables are refreshed only when the view did not exist before this call.
         If Not esiste Then
             Call RefreshLinks()
@@ -136,8 +137,8 @@ Partial Module GestioneBilanci
 
         sql = "drop view BilancioStato"
         EseguiSqlComm(sql)
-        ' From here on, any error jumps to L0, which resumes at the following statement. A failed
-        ' create therefore does not stop the refresh.
+        ' From here on, any error jumps to L0, which passes it on to the caller. A failed
+        ' create therefore stops the refresh.
         On Error GoTo L0
 
         sql = " CREATE VIEW [BilancioStato] AS "
@@ -237,7 +238,7 @@ Partial Module GestioneBilanci
         sql += vbCrLf & " conti.idconto, "
         sql += vbCrLf & " ClassificazioneBilancio_Stati.IdStato"
 
-        EseguiSqlComm(sql)
+        cn.Execute(sql)
         ' Unlike CaricaBilancio, this refresh runs on every call, whether or not the view existed
         ' before.
         Call RefreshLinks()
@@ -245,6 +246,6 @@ Partial Module GestioneBilanci
         ' Keeps the normal path from falling into the error handler below.
         Exit Sub
 L0:
-        Resume Next
+        Err.Raise(Err.Number, Err.Source, Err.Description)
     End Sub
 End Module
