@@ -136,24 +136,24 @@ Partial Module GestioneBilanci
 
                 Dim F As Integer
 
-                ' F ends up as the full length in both branches. Level 3 therefore takes
-                ' everything between the second dot and the trailing dot: "A.I.2.a" gives "2.a".
+                ' F is the third dot when one exists, otherwise the full length. Level 3 therefore
+                ' takes the text between the second and third dots: "A.I.2.a" gives "2".
                 If Len(appoggio) > D Then
                     posizioni = 3
-                    F = Len(appoggio)
+                    F = InStr(D + 1, appoggio, ".")
                 Else
                     F = Len(appoggio)
                 End If
 
 
                 Dim G As Integer
-                ' G and l are always the full length. InStr starting past the end of the string
+                ' G and l fall back to the full length. InStr starting past the end of the string
                 ' returns 0.
                 If Not IsNothing.IsNt(InStr(F + 1, appoggio, ".")) Then
                     posizioni = 4
 
 
-                    G = Len(appoggio)
+                    G = InStr(F + 1, appoggio, ".")
                 Else
                     G = Len(appoggio)
 
@@ -161,7 +161,7 @@ Partial Module GestioneBilanci
                 Dim l As Integer
                 If Not IsNothing.IsNt(InStr(G + 1, appoggio, ".")) Then
                     posizioni = 5
-                    l = Len(appoggio)
+                    l = InStr(G + 1, appoggio, ".")
 
                 Else
 
