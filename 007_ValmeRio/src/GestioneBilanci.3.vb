@@ -339,10 +339,10 @@ Partial Module GestioneBilanci
         ' Closes the parenthesis opened after "Create view ... as".
         VistaDaAzzerare = VistaDaAzzerare & vbCrLf & " ) "
 
-        ' An error in the create is also passed over by Resume Next, so the caller gets no signal.
+        ' An error in the create is not passed over, so it is raised to the caller.
         ' If the create fails after a successful drop, no view remains.
-        On Error GoTo Errore0
-        ModuliUniversali.EseguiSqlComm(VistaDaAzzerare)
+        On Error GoTo 0
+        cn.Execute(VistaDaAzzerare)
         Exit Sub
 
 Errore0:
