@@ -119,7 +119,9 @@ Partial Module GestioneBilanci
         rrcd4.Fields("IdGruppo").Value = Conto_Collegato(rrcd4.Fields("idconto").Value)
 
         ' From here to the end of the Sub, any failing statement is skipped and execution
-        ' continues with the next one. This also covers the updates and the whole second pair.
+        ' continues with the next one, except a failed update of this first leg: it runs with
+        ' rrcd4.Update, as Cn_rrcd1Update swallows its own errors, and its error is passed to
+        ' the caller. This also covers the other updates and the whole second pair.
         On Error Resume Next
         ' idValuta is set to 1001 above, so the importo fields always copy the euro fields after
         ' the sign split. The two sets of fields therefore hold the same amounts.
@@ -134,7 +136,16 @@ Partial Module GestioneBilanci
             .Fields("IsoValuta").Value = F_ValutaIso(F_ValutaReport(.Fields("idprogettorendiconto").Value))
             .Fields("TassoCambio").Value = 1
         End With
-        Cn_rrcd1Update(rrcd4)
+        Err.Clear()
+        rrcd4.Update()
+        If Err.Number <> 0 Then
+            Dim errNumero As Integer = Err.Number
+            Dim errDescrizione As String = Err.Description
+            If rrcd4.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
+            rrcd4.Close()
+            On Error GoTo 0
+            Err.Raise(errNumero, , errDescrizione)
+        End If
 
         rrcd4.AddNew()
         If C_Progetto = 10000001 Then
@@ -220,6 +231,7 @@ Partial Module GestioneBilanci
         ' conti is reset so that a NULL sum for the second account does not reuse the amount from
         ' the first pair.
         conti = 0
+        DValuta = 0
         ' Same query shape as the first one, on F_ContoTransfersDaLoco, with the same office and
         ' date rules.
         sql = "select sum(Eurodepositi-europrelievi) as Importo , sum(DValuta-AValuta) as DValuta"
