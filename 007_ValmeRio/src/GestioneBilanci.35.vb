@@ -12,9 +12,9 @@ Partial Module GestioneBilanci
                         ByRef DataReg As Date, ByRef descrizione As String, ByRef nome As String, ByRef nr_record As Double, _
                         ByRef Check2 As Boolean, ByRef Inizio As Integer, ByRef Fine As Integer)
 
-        ' A failing statement is skipped and the rest still runs, so a failed save does not stop
-        ' the later rows or the link record.
-        On Error Resume Next
+        ' A failing statement stops the routine and the error goes back to the caller, so a failed
+        ' save does not let the later rows or the link record be written.
+        On Error GoTo ErroreEstingui
         ' iii supplies the transaction number shared by both rows of the first pair.
         AggiornaProgressivoPrimaNota(iii)
         nr_record = iii
@@ -488,6 +488,13 @@ Partial Module GestioneBilanci
         End With
 
         rrcd4.Close()
-
+        Exit Sub
+ErroreEstingui:
+        ' The row left pending in rrcd4 is dropped and rrcd4 closed, as on a normal exit, so the
+        ' caller's next row starts clean.
+        Dim errNumero As Integer = Err.Number
+        Dim errDescrizione As String = Err.Description
+        If rrcd4.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd4.CancelUpdate() : rrcd4.Close()
+        Err.Raise(errNumero, , errDescrizione)
     End Sub
 End Module
