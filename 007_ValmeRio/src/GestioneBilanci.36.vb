@@ -72,8 +72,17 @@ Partial Module GestioneBilanci
             .Fields("importoprelievi").Value = 0
             .Fields("eurodepositi").Value = Euro
             .Fields("europrelievi").Value = 0
-            .Fields("DValuta").Value = 0
+            .Fields("DValuta").Value = DValuta
             .Fields("AValuta").Value = 0
+
+            If .Fields("AValuta").Value < 0 Then
+                .Fields("DValuta").Value = .Fields("AValuta").Value * (-1)
+                .Fields("AValuta").Value = 0
+            End If
+            If .Fields("DValuta").Value < 0 Then
+                .Fields("AValuta").Value = .Fields("DValuta").Value * (-1)
+                .Fields("DValuta").Value = 0
+            End If
 
             ' A negative amount moves to the opposite column as a positive, so no stored amount is
             ' negative. For example, Euro = -150 ends as eurodepositi 0 and europrelievi 150.
