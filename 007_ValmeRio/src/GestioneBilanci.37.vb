@@ -79,8 +79,8 @@ Partial Module GestioneBilanci
 
             .Fields("eurodepositi").Value = Euro
             .Fields("europrelievi").Value = 0
-            ' Both currency columns are 0 on this row, so their sign checks below change nothing.
-            .Fields("DValuta").Value = 0
+            ' The first row debits DValuta, matching the credit on the second row.
+            .Fields("DValuta").Value = DValuta
             .Fields("AValuta").Value = 0
             ' A negative value moves, as a positive, to the opposite column. Example: importo =
             ' -150 ends as importodepositi 0 and importoprelievi 150. The withdrawal side is
