@@ -179,7 +179,7 @@ Partial Module GestioneBilanci
             .Fields("eurodepositi").Value = Euro
             .Fields("europrelievi").Value = 0
             .Fields("dvaluta").Value = 0
-            .Fields("avaluta").Value = DValuta
+            .Fields("avaluta").Value = 0
 
             If .Fields("AValuta").Value < 0 Then
                 .Fields("DValuta").Value = .Fields("AValuta").Value * -1
