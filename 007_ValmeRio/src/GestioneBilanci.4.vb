@@ -509,12 +509,12 @@ Partial Module GestioneBilanci
         ' This closes the parenthesis opened after "as" in the CREATE VIEW text.
         Condizione = Condizione + vbCrLf + " ) "
 
-        On Error GoTo ControlloTerm
+        On Error GoTo 0
 
-        EseguiSqlComm(Condizione)
+        cn.Execute(Condizione)
         Exit Sub
 
-' Resume Next continues after the failing statement, and no error is passed back to the caller.
+' Resume Next continues after the failing statement, and no error before the create is passed back to the caller.
 ControlloTerm:
 
         Resume Next
