@@ -17,8 +17,8 @@ Partial Module GestioneBilanci
         If IsNt(IsoValuta) Then Exit Sub
 
         ' The handler is set before the drop, so a missing view on the first run does not stop the
-        ' rebuild. Every error resumes at the next statement, so the caller is never told whether
-        ' the view was created.
+        ' rebuild. Errors before the create view resume at the next statement; an error from the
+        ' create view itself reaches the caller.
         On Error GoTo ERR_StampaBilanio
 
         Dim Sql As String
@@ -382,7 +382,7 @@ Partial Module GestioneBilanci
         ' This closes the parenthesis opened after "as" in the Create view statement.
         Sql = Sql & vbCrLf & " ) "
 
-        On Error GoTo ERR_StampaBilanio
+        On Error GoTo 0
         cn.Execute(Sql)
 
         Exit Sub
