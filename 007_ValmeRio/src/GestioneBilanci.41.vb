@@ -10,9 +10,8 @@ Partial Module GestioneBilanci
     ''' rrcd0 must be on the source row.
     ''' </summary>
     Public Sub ChiudiField(ByRef C_Sede As Double, ByRef C_SedeAmm As Double, ByRef C_Valuta As Double, ByRef importo As Double, ByRef Euro As Double, ByVal ImpReport As Double, ByRef DValuta As Double, ByRef data As Date, ByRef DataReg As Date, ByRef descrizione As String, ByRef nome As String, ByRef nr_record As Double, ByRef Check2 As Boolean, ByRef InizioCf As Integer, ByRef FineCf As Integer)
-        ' Any error shows its message and Resume Next continues at the following statement, so a
-        ' failed AddNew or Update does not stop the later rows or the link record from being
-        ' written.
+        ' Any error shows its message and leaves the procedure with the error, so a failed AddNew
+        ' or Update stops the later rows and the link record from being written.
         On Error GoTo Erroregestionibilanci
         ' After this call, iii is used as the transaction number for both rows of the first
         ' transaction.
@@ -482,7 +481,12 @@ Partial Module GestioneBilanci
         Exit Sub
 Erroregestionibilanci:
         MsgBox(Err.Description)
-        Resume Next
+        ' The row left pending in rrcd4 is dropped, so the next posting starts clean, and the
+        ' error goes back to the caller, which then keeps the work row.
+        Dim errNumero As Integer = Err.Number
+        Dim errDescrizione As String = Err.Description
+        If rrcd4.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd4.CancelUpdate() : rrcd4.Close()
+        Err.Raise(errNumero, , errDescrizione)
     End Sub
 
 
