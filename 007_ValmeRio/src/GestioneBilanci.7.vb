@@ -408,6 +408,17 @@ Partial Module GestioneBilanci
 
             Filtro = Filtro & vbCrLf & " )))  "
 
+        Else
+            Filtro = Filtro & vbCrLf & " and (NOT EXISTS"
+            Filtro = Filtro & vbCrLf & " (SELECT  numerotransazione FROM  " & NomeContabilità & " AS B "
+            Filtro = Filtro & vbCrLf & "  WHERE"
+            Filtro = Filtro & vbCrLf & " B.NumeroTransazione =  P.NumeroTransazione"
+            Filtro = Filtro & vbCrLf & " and B.idsede =  P.idsede"
+            Filtro = Filtro & vbCrLf & " and ("
+            Filtro = Filtro & vbCrLf & " b.idconto = " & Id_contoChiusuraP()
+            Filtro = Filtro & vbCrLf & " or"
+            Filtro = Filtro & vbCrLf & " b.idconto = " & Id_contoChiusuraE()
+            Filtro = Filtro & vbCrLf & " )))  "
         End If
 
 
