@@ -33,8 +33,8 @@ Partial Module GestioneBilanci
         Dim ValutaSql As String = Replace(IsoValuta, "'", "''")
         Dim DonorSql As String = Replace(C_Donor, "'", "''")
 
-        ' From here on, any runtime error resumes at the statement after the one that failed, and
-        ' no error reaches the caller.
+        ' Until the drop below has run, any runtime error resumes at the statement after the one
+        ' that failed.
         On Error GoTo errore
 
 
@@ -42,6 +42,7 @@ Partial Module GestioneBilanci
         ' raises an error because no view exists yet, the handler carries on with the CREATE.
         Condizione = "drop view EstrazioneBilancioRpt "
         EseguiSqlComm(Condizione)
+        On Error GoTo 0
 
         Escluso = False
         If Check1 = 1 Then
@@ -755,11 +756,11 @@ Partial Module GestioneBilanci
         ' Closes the parenthesis opened after "as" at the start of the view text.
         Condizione = Condizione & vbCrLf & " ) "
 
-        On Error GoTo errore
+        On Error GoTo 0
 
-        ' If this CREATE fails, the view dropped above stays absent and the sub still returns
-        ' normally.
-        EseguiSqlComm(Condizione)
+        ' If this CREATE fails, the view dropped above stays absent and the error reaches the
+        ' caller.
+        cn.Execute(Condizione)
 
         Exit Sub
 
