@@ -69,17 +69,21 @@ Friend Class GestioneBudgetVisualizzaSaldi
 
         Select Case N_revisione
             Case 1
-                sql = sql & vbCrLf & " (BudgetRevised1 * 1000000) /" & Quotazione
+                sql = sql & vbCrLf & " ((BudgetRevised1 * 1000000) /" & Quotazione
             Case 2
-                sql = sql & vbCrLf & " (BudgetRevised2 * 1000000) /" & Quotazione
+                sql = sql & vbCrLf & " ((BudgetRevised2 * 1000000) /" & Quotazione
             Case 3
-                sql = sql & vbCrLf & " (BudgetRevised3 * 1000000) /" & Quotazione
+                sql = sql & vbCrLf & " ((BudgetRevised3 * 1000000) /" & Quotazione
             Case 4
-                sql = sql & vbCrLf & "  (BudgetRevised4 * 1000000) /" & Quotazione
+                sql = sql & vbCrLf & "  ((BudgetRevised4 * 1000000) /" & Quotazione
             Case 5
-                sql = sql & vbCrLf & " (BudgetRevised5 * 1000000) /" & Quotazione
+                sql = sql & vbCrLf & " ((BudgetRevised5 * 1000000) /" & Quotazione
             Case Else
-                sql = sql & vbCrLf & " (budgetapproved"
+                If F_ValutaReport(Id_Progetto) = 1001 Then
+                    sql = sql & vbCrLf & " (budgetapproved"
+                Else
+                    sql = sql & vbCrLf & " ((BudgetProposal * 1000000) /" & Quotazione
+                End If
         End Select
 
         sql = sql & vbCrLf & " )"
