@@ -117,7 +117,7 @@ Partial Friend Class GestioneBustePagaLocoCorrezione_14
             & vbCrLf & " order by conti.NomeConto+ ' ' +  conti.contoreport"
         CaricaCB(DcContoCp, sql, "NomeConto", "idconto")
         On Error Resume Next
-        DcContoCp.Text = CaricaValore("conti", "nomeconto", "idconto", C_contoCp)
+        DcContoCp.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_contoCp)
 
     End Sub
     Private Sub Ref_nr_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Ref_nr.Enter
