@@ -38,6 +38,7 @@ Partial Friend Class GestioneBustePagaLocoCorrezione_14
         ' Only the row the cursor opens on is rewritten. Other rows for the same transaction and
         ' office keep their contact.
         rrcd4.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+        If rrcd4.EOF = False Then
         rrcd4("idContatto").Value = C_Contatto
         ' The description is kept to 60 characters. The test string has a two-space separator:
         ' with a 10-character date, names up to 37 characters keep the full "Emolumento" prefix.
@@ -54,6 +55,7 @@ Partial Friend Class GestioneBustePagaLocoCorrezione_14
         rrcd4("IdGruppo").Value = Conto_Collegato(rrcd4("idconto").Value)
 
         rrcd4.Update()
+        End If
         rrcd4.Close()
         sql = "SELECT * FROM bustetesta WHERE  idbusta = "
         sql = sql & vbCrLf & Id_Busta
