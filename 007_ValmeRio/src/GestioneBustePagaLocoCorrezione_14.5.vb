@@ -12,11 +12,12 @@ Partial Friend Class GestioneBustePagaLocoCorrezione_14
         TblInput = "Select * from BusteTesta where idbusta =" & Id_Busta
         With rrcd4
             .Open(TblInput, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
-            ' From here on, this replaces the handler above: failed field assignments are skipped
-            ' silently. Only errors from the query and open reach Errore_Agg_Buste.
+            ' Until the header update, this replaces the handler above: failed field assignments
+            ' are skipped silently. Errors from the query, open and the updates reach Errore_Agg_Buste.
             On Error Resume Next
             If .EOF Then
                 .AddNew()
+                .Fields("idbusta").Value = Id_Busta
             End If
 
             ' Advances, other deductions and the tax adjustment are always reset to zero on the
@@ -87,6 +88,7 @@ Partial Friend Class GestioneBustePagaLocoCorrezione_14
                 .Fields("AccontiPagamenti").Value = 0
             End If
             .Fields("numerotransazione").Value = NumeroTransazione.Text
+            On Error GoTo Errore_Agg_Buste
             Cn_rcd1Update(rrcd4)
             .Close()
         End With
@@ -124,6 +126,7 @@ Partial Friend Class GestioneBustePagaLocoCorrezione_14
         Exit Sub
 Errore_Agg_Buste:
         MsgBox(Err.Description)
+        Errore = True
         ' Continues with the statement after the one that failed, so the remaining fields are
         ' still written.
         Resume Next
@@ -234,6 +237,7 @@ Errore_Agg_Buste:
         ' validation happens between these steps.
         RegistraStipendi()
         AggiornaTabelleBuste()
+        If Errore = True Then Exit Sub
         RegistraPagamento()
         AggiornaTabellaPagamento()
         Id_Pagamento = 0
