@@ -10,7 +10,7 @@ Partial Class GestioneBustePagaLocoCorrezione_14
         If IsNt(DataPagamento.Text) Then Exit Sub
         If IsNt(C_contoCp) Then Exit Sub
         If IsNt(C_valutaPagamento) Then Exit Sub
-        If IsNt(Acconti.Text) Then Exit Sub
+        If IsNt(Acconti.Text) And IsNt(N_Pagamento.Text) Then Exit Sub
         If IsNt(DescrizionePagamento.Text) Then Exit Sub
         If IsNt(DataReportPag.Text) Then DataReportPag.Text = DataPagamento.Text
 
@@ -32,7 +32,7 @@ Partial Class GestioneBustePagaLocoCorrezione_14
         C_Tasso_Cambio_Competenza = 0
 
 
-        C_Cambio = CDbl(Acconti.Text)
+        If Not IsNt(Acconti.Text) Then C_Cambio = CDbl(Acconti.Text)
 
         If C_Cambio < 0 Then C_Cambio = C_Cambio * -1
 
@@ -47,11 +47,19 @@ Partial Class GestioneBustePagaLocoCorrezione_14
 
         If IsNt(Acconti.Text) And Not IsNt(N_Pagamento.Text) Then
 
-            sql = "delete * from bustetestapagamento"
+            sql = "delete from bustetestapagamento"
             sql = sql & vbNewLine & " WHERE NumeroTransazione = "
             sql = sql & N_Pagamento.Text
             sql = sql & vbNewLine & " and idsedelocale = "
             sql = sql & CStr(Sede_Passaggio_Pagamento)
+            cn.Execute(sql)
+
+            sql = "delete from PartitaDoppia"
+            sql = sql & vbNewLine & " WHERE NumeroTransazione = "
+            sql = sql & N_Pagamento.Text
+            sql = sql & vbNewLine & " and idsede = "
+            sql = sql & CStr(Sede_Passaggio_Pagamento)
+            cn.Execute(sql)
 
 
 
@@ -177,7 +185,7 @@ Partial Class GestioneBustePagaLocoCorrezione_14
         rs.Fields("IdValuta").Value = C_valutaPagamento
         rs.Fields("idprogettorendiconto").Value = Cd_Progetto
 
-        On Error Resume Next
+        On Error GoTo ErrPagamento
         rrcd4.Fields("DValuta").Value = 0
         rrcd4.Fields("AValuta").Value = 0
 
@@ -204,7 +212,7 @@ Partial Class GestioneBustePagaLocoCorrezione_14
 
         While rs.EOF = False
             rs.MoveNext()
-            rs.Delete()
+            If rs.EOF = False Then rs.Delete()
         End While
         rs.Close()
         rs = Nothing
@@ -304,7 +312,7 @@ Partial Class GestioneBustePagaLocoCorrezione_14
         rs.Fields("IdValuta").Value = C_valutaPagamento
         rs.Fields("idprogettorendiconto").Value = Cd_Progetto
 
-        On Error Resume Next
+        On Error GoTo ErrPagamento
 
         rrcd4.Fields("DValuta").Value = 0
         rrcd4.Fields("AValuta").Value = 0
@@ -331,13 +339,19 @@ Partial Class GestioneBustePagaLocoCorrezione_14
         Cn_rcd1Update(rrcd4)
         While rs.EOF = False
             rs.MoveNext()
-            rs.Delete()
+            If rs.EOF = False Then rs.Delete()
         End While
         rs = Nothing
 
 
 10:     Close_rrcd()
         Exit Sub
+ErrPagamento:
+        Dim ErrNumero As Integer = Err.Number
+        Dim ErrFonte As String = Err.Source
+        Dim ErrDescrizione As String = Err.Description
+        Close_rrcd()
+        Err.Raise(ErrNumero, ErrFonte, ErrDescrizione)
         Resume 10
     End Sub
 
