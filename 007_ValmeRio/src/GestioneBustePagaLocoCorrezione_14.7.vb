@@ -58,7 +58,7 @@ Partial Friend Class GestioneBustePagaLocoCorrezione_14
         Altre_vP = 0
         Rimb_Oneri = 0.0#
         Deposito = 0.0#
-        Irpef = IrpefLorda.Text + 0
+        Irpef = ImportoTesto(IrpefLorda.Text)
         Imponibile = 0.0#
 
         Deposito = eurodepositi.Text + 0
@@ -66,11 +66,11 @@ Partial Friend Class GestioneBustePagaLocoCorrezione_14
         ' on the contribution lines. For example, eurodepositi 900 with OneriOng0 = 50 and
         ' OneriOng1 = 30 gives a Deposito of 980.
         If C_Personalizza = True Then
-            Deposito = Deposito + OneriOng0.Text + 0
-            Deposito = Deposito + OneriOng1.Text + 0
-            Deposito = Deposito + OneriOng2.Text + 0
-            Deposito = Deposito + OneriOng3.Text + 0
-            Deposito = Deposito + OneriOng4.Text + 0
+            Deposito = Deposito + ImportoTesto(OneriOng0.Text)
+            Deposito = Deposito + ImportoTesto(OneriOng1.Text)
+            Deposito = Deposito + ImportoTesto(OneriOng2.Text)
+            Deposito = Deposito + ImportoTesto(OneriOng3.Text)
+            Deposito = Deposito + ImportoTesto(OneriOng4.Text)
         Else
             Deposito = Deposito
         End If
@@ -374,24 +374,24 @@ Partial Friend Class GestioneBustePagaLocoCorrezione_14
                         If Combo1.Text = "Debito" Then
 
                             ' inizializzazione 057R
-                            .Fields("europrelievi").Value = .Fields("europrelievi").Value + (Oneri0.Text + 0) + (OneriOng0.Text + 0)
+                            .Fields("europrelievi").Value = .Fields("europrelievi").Value + ImportoTesto(Oneri0.Text) + ImportoTesto(OneriOng0.Text)
 
 
                         Else
                             ' inizializzazione 057R
-                            .Fields("eurodepositi").Value = .Fields("eurodepositi").Value + (Oneri0.Text + 0) + (OneriOng0.Text + 0)
+                            .Fields("eurodepositi").Value = .Fields("eurodepositi").Value + ImportoTesto(Oneri0.Text) + ImportoTesto(OneriOng0.Text)
 
 
                         End If
                     Else
                         If Combo1.Text = "Debito" Then
                             ' 057R
-                            .Fields("importoprelievi").Value = .Fields("importoprelievi").Value + (Oneri0.Text + 0) + (OneriOng0.Text + 0)
+                            .Fields("importoprelievi").Value = .Fields("importoprelievi").Value + ImportoTesto(Oneri0.Text) + ImportoTesto(OneriOng0.Text)
 
 
                         Else
                             ' 057R
-                            .Fields("importodepositi").Value = .Fields("importodepositi").Value + (Oneri0.Text + 0) + (OneriOng0.Text + 0)
+                            .Fields("importodepositi").Value = .Fields("importodepositi").Value + ImportoTesto(Oneri0.Text) + ImportoTesto(OneriOng0.Text)
 
 
                         End If
@@ -492,22 +492,22 @@ Partial Friend Class GestioneBustePagaLocoCorrezione_14
                     If C_valuta = 1001 Then
                         If Combo1.Text = "Debito" Then
 
-                            .Fields("europrelievi").Value = .Fields("europrelievi").Value + (Oneri1.Text + 0) + (OneriOng1.Text + 0)
+                            .Fields("europrelievi").Value = .Fields("europrelievi").Value + ImportoTesto(Oneri1.Text) + ImportoTesto(OneriOng1.Text)
 
 
                         Else
 
-                            .Fields("eurodepositi").Value = .Fields("eurodepositi").Value + (Oneri1.Text + 0) + (OneriOng1.Text + 0)
+                            .Fields("eurodepositi").Value = .Fields("eurodepositi").Value + ImportoTesto(Oneri1.Text) + ImportoTesto(OneriOng1.Text)
 
 
                         End If
                     Else
                         If Combo1.Text = "Debito" Then
-                            .Fields("importoprelievi").Value = .Fields("importoprelievi").Value + (Oneri1.Text + 0) + (OneriOng1.Text + 0)
+                            .Fields("importoprelievi").Value = .Fields("importoprelievi").Value + ImportoTesto(Oneri1.Text) + ImportoTesto(OneriOng1.Text)
 
                         Else
 
-                            .Fields("importodepositi").Value = .Fields("importodepositi").Value + (Oneri1.Text + 0) + (OneriOng1.Text + 0)
+                            .Fields("importodepositi").Value = .Fields("importodepositi").Value + ImportoTesto(Oneri1.Text) + ImportoTesto(OneriOng1.Text)
                         End If
                         .Fields("europrelievi").Value = CambiUtilizza.Cambio(TextValuta, .Fields("importoprelievi").Value, datareport.Text)
                         .Fields("eurodepositi").Value = CambiUtilizza.Cambio(TextValuta, .Fields("importodepositi").Value, datareport.Text)
@@ -612,19 +612,19 @@ Partial Friend Class GestioneBustePagaLocoCorrezione_14
                     If C_valuta = 1001 Then
                         If Combo1.Text = "Debito" Then
 
-                            .Fields("europrelievi").Value = .Fields("europrelievi").Value + (Oneri2.Text + 0) + (OneriOng2.Text + 0)
+                            .Fields("europrelievi").Value = .Fields("europrelievi").Value + ImportoTesto(Oneri2.Text) + ImportoTesto(OneriOng2.Text)
 
                         Else
-                            .Fields("eurodepositi").Value = .Fields("eurodepositi").Value + (Oneri2.Text + 0) + (OneriOng2.Text + 0)
+                            .Fields("eurodepositi").Value = .Fields("eurodepositi").Value + ImportoTesto(Oneri2.Text) + ImportoTesto(OneriOng2.Text)
 
                         End If
                     Else
                         If Combo1.Text = "Debito" Then
 
-                            .Fields("importoprelievi").Value = .Fields("importoprelievi").Value + (Oneri2.Text + 0) + (OneriOng2.Text + 0)
+                            .Fields("importoprelievi").Value = .Fields("importoprelievi").Value + ImportoTesto(Oneri2.Text) + ImportoTesto(OneriOng2.Text)
 
                         Else
-                            .Fields("importodepositi").Value = .Fields("importodepositi").Value + (Oneri2.Text + 0) + (OneriOng2.Text + 0)
+                            .Fields("importodepositi").Value = .Fields("importodepositi").Value + ImportoTesto(Oneri2.Text) + ImportoTesto(OneriOng2.Text)
                         End If
                         .Fields("europrelievi").Value = CambiUtilizza.Cambio(TextValuta, .Fields("importoprelievi").Value, datareport.Text)
                         .Fields("eurodepositi").Value = CambiUtilizza.Cambio(TextValuta, .Fields("importodepositi").Value, datareport.Text)
@@ -726,24 +726,24 @@ Partial Friend Class GestioneBustePagaLocoCorrezione_14
                     If C_valuta = 1001 Then
                         If Combo1.Text = "Debito" Then
 
-                            .Fields("europrelievi").Value = .Fields("europrelievi").Value + (Oneri3.Text + 0) + (OneriOng3.Text + 0)
+                            .Fields("europrelievi").Value = .Fields("europrelievi").Value + ImportoTesto(Oneri3.Text) + ImportoTesto(OneriOng3.Text)
                         Else
 
                             '057r
-                            .Fields("eurodepositi").Value = .Fields("eurodepositi").Value + (Oneri3.Text + 0) + (OneriOng3.Text + 0)
+                            .Fields("eurodepositi").Value = .Fields("eurodepositi").Value + ImportoTesto(Oneri3.Text) + ImportoTesto(OneriOng3.Text)
 
 
                         End If
                     Else
                         If Combo1.Text = "Debito" Then
                             '057r
-                            .Fields("importoprelievi").Value = .Fields("importoprelievi").Value + (Oneri3.Text + 0) + (OneriOng3.Text + 0)
+                            .Fields("importoprelievi").Value = .Fields("importoprelievi").Value + ImportoTesto(Oneri3.Text) + ImportoTesto(OneriOng3.Text)
 
 
                         Else
 
                             '057r
-                            .Fields("importodepositi").Value = .Fields("importodepositi").Value + (Oneri3.Text + 0) + (OneriOng3.Text + 0)
+                            .Fields("importodepositi").Value = .Fields("importodepositi").Value + ImportoTesto(Oneri3.Text) + ImportoTesto(OneriOng3.Text)
 
                         End If
                         .Fields("europrelievi").Value = CambiUtilizza.Cambio(TextValuta, .Fields("importoprelievi").Value, datareport.Text)
@@ -844,17 +844,17 @@ Partial Friend Class GestioneBustePagaLocoCorrezione_14
                     If C_valuta = 1001 Then
                         If Combo1.Text = "Debito" Then
 
-                            .Fields("europrelievi").Value = .Fields("europrelievi").Value + (Oneri4.Text + 0) + (OneriOng4.Text + 0)
+                            .Fields("europrelievi").Value = .Fields("europrelievi").Value + ImportoTesto(Oneri4.Text) + ImportoTesto(OneriOng4.Text)
 
                         Else
 
-                            .Fields("eurodepositi").Value = .Fields("eurodepositi").Value + (Oneri4.Text + 0) + (OneriOng4.Text + 0)
+                            .Fields("eurodepositi").Value = .Fields("eurodepositi").Value + ImportoTesto(Oneri4.Text) + ImportoTesto(OneriOng4.Text)
                         End If
                     Else
                         If Combo1.Text = "Debito" Then
-                            .Fields("importoprelievi").Value = .Fields("importoprelievi").Value + (Oneri4.Text + 0) + (OneriOng4.Text + 0)
+                            .Fields("importoprelievi").Value = .Fields("importoprelievi").Value + ImportoTesto(Oneri4.Text) + ImportoTesto(OneriOng4.Text)
                         Else
-                            .Fields("importodepositi").Value = .Fields("importodepositi").Value + (Oneri4.Text + 0) + (OneriOng4.Text + 0)
+                            .Fields("importodepositi").Value = .Fields("importodepositi").Value + ImportoTesto(Oneri4.Text) + ImportoTesto(OneriOng4.Text)
                         End If
                         .Fields("europrelievi").Value = CambiUtilizza.Cambio(TextValuta, .Fields("importoprelievi").Value, datareport.Text)
                         .Fields("eurodepositi").Value = CambiUtilizza.Cambio(TextValuta, .Fields("importodepositi").Value, datareport.Text)
@@ -1334,4 +1334,11 @@ Trattaerr:
         MsgBox(Err.Description)
         Resume Next
     End Sub
+
+    Private Function ImportoTesto(ByVal Testo As String) As Double
+        If IsNothing.IsNt(Testo) Then
+            Return 0
+        End If
+        Return Testo + 0
+    End Function
 End Class
