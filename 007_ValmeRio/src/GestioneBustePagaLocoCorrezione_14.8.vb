@@ -102,7 +102,7 @@ Partial Friend Class GestioneBustePagaLocoCorrezione_14
     sql = sql & vbCrLf & " bustedettaglio AS T "
     sql = sql & vbCrLf & " where T.idbusta=" & Id_Busta
     rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-    If rrcd1.EOF = False Then
+    If rrcd1.EOF = False AndAlso IsDBNull(rrcd1.Fields("eurodepositi").Value) = False Then
       eurodepositi.Text = FormatNumber(rrcd1!eurodepositi, 2)
     Else
       eurodepositi.Text = "0,00"
