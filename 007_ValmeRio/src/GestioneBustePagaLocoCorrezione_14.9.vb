@@ -90,7 +90,7 @@ Partial Class GestioneBustePagaLocoCorrezione_14
         ' The account text is built in the lookup expression as nomeconto and contoreport joined
         ' by a space.
         DcContoCp.Text = CaricaValoriControlli.CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_contoCp)
-        ComboSedeAmm.Text = CaricaValoriControlli.CaricaValore("elencosedi", "città", "idsede", C_SedeAmm)
+        ComboSedeAmm.Text = CaricaValoriControlli.CaricaValore("elencosedi", "città", "idsede", C_SedeAmmPag)
         DataCombo3.Text = CaricaValoriControlli.CaricaValore("valute", "descrizione", "id", C_valutaPagamento)
         ComboSede.Text = CaricaValoriControlli.CaricaValore("elencosedi", "città", "idsede", C_SedeCompetenza)
         DcContoCp.Focus()
