@@ -286,7 +286,7 @@ Friend Class GestioneBustePagaLocoPagOneriLocali
 			' set before this line.
 			.Fields("IdGruppo").Value = Conto_Collegato(.Fields("idconto").Value)
 			.Fields("IDContattoCp").Value = 0
-			.Fields("IdSedeCompetenza").Value = Id_SedeGlobale
+			.Fields("IdSedeCompetenza").Value = C_Sede
 			.Fields("IdSedeAmm").Value = C_SedeAmm
 			.Update()
 			.Close()
@@ -834,7 +834,7 @@ Friend Class GestioneBustePagaLocoPagOneriLocali
 				Acconti.Text = FormatNumber(rrcd0.Fields("Debito").Value, 2)
 			ElseIf IsNt(rrcd0.Fields("debitoeuro")) = False Then
 				C_valutaPagamento = 1001
-				Acconti.Text = rrcd0.Fields("Debito").Value
+				Acconti.Text = rrcd0.Fields("debitoeuro").Value
 			End If
 			If IsNt(rrcd0.Fields("idprogettorendiconto")) = False Then
 				C_Progetto = rrcd0.Fields("idprogettorendiconto").Value
@@ -935,7 +935,7 @@ SalvaErrore:
 		On Error Resume Next
 		Stringa = "%.0"
 		sql = "select conti.idconto, "
-		sql = sql & vbCrLf & " conti.NomeContom"
+		sql = sql & vbCrLf & " conti.NomeConto"
 		sql = sql & vbCrLf & " from  conti "
 		sql = sql & vbCrLf & " where  "
 		sql = sql & StringaFinCashLoco()
@@ -1004,7 +1004,7 @@ SalvaErrore:
 			.AddNew()
 			.Fields("Correzione").Value = 0
 			.Fields("IdSedeAmm").Value = C_SedeAmm
-			.Fields("IdSedeCompetenza").Value = Id_SedeGlobale
+			.Fields("IdSedeCompetenza").Value = C_Sede
 			.Fields("dataTransazione").Value = DataPagamento.Text
 			.Fields("Description").Value = DescrizionePagamento.Text
 			.Fields("ref_nr").Value = ""
@@ -1063,7 +1063,7 @@ SalvaErrore:
             .AddNew()
             .Fields("Correzione").Value = 0
             .Fields("IdSedeAmm").Value = C_SedeAmm
-            .Fields("IdSedeCompetenza").Value = Id_SedeGlobale
+            .Fields("IdSedeCompetenza").Value = C_Sede
             .Fields("idprogetto").Value = 10000001
             .Fields("dataTransazione").Value = DataPagamento.Text
             .Fields("Description").Value = DescrizionePagamento.Text
