@@ -16,6 +16,7 @@ Partial Friend Class GestioneBustePagaLoco_14
         ' because they are handled after the insert.
         rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
         'inserisce nella tabella
+        Try
         With rrcd1
             .AddNew()
             ' The number is stored as typed, while the query above compares it through Val.
@@ -151,6 +152,13 @@ Partial Friend Class GestioneBustePagaLoco_14
             .Update()
             .Close()
         End With
+        Catch
+            If (rrcd1.State And ADODB.ObjectStateEnum.adStateOpen) <> 0 Then
+                If rrcd1.EditMode = ADODB.EditModeEnum.adEditAdd Then rrcd1.CancelUpdate()
+                rrcd1.Close()
+            End If
+            Throw
+        End Try
         'chiude transazione
         If Not IsNt(IrpefLorda.Text) Then
             SalvaRigaOneri()
@@ -227,8 +235,8 @@ Partial Friend Class GestioneBustePagaLoco_14
                 End If
             End If
             ' The prefix counts toward the 60-character limit.
-            If Len("Pag. " & CampoDes.Text) < 61 Then
-                .Fields("Description").Value = "Pag. " & CampoDes.Text
+            If Len("Advance " & CampoDes.Text) < 61 Then
+                .Fields("Description").Value = "Advance " & CampoDes.Text
             Else
                 .Fields("Description").Value = Mid("Advance " & CampoDes.Text, 1, 60)
             End If
