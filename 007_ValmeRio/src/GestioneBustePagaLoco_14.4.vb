@@ -4,7 +4,7 @@ Partial Friend Class GestioneBustePagaLoco_14
 	Private Sub CaricaParametri()
 		Dim Totale As Double
 
-		If IsNothing.IsNt(C_Conto) Then Exit Sub
+		If IsNothing.IsNt(Cd_conto) Then Exit Sub
 
 		TblInput = "select * from Conti where idconto = "
 		TblInput = TblInput & Cd_conto 'Filtra sulla tabella dove il valore idconto è = a cdconto
@@ -273,7 +273,7 @@ Err_Parametri:
 		End If
 
 		If Not IsNothing.IsNt(Cd_Progetto) Then
-			If Not Funzioni_datadefinitiva.DataValiditaProgetto(CDate(DataReport.Text), Cd_Progetto) Then
+			If IsDate(DataReport.Text) AndAlso Not Funzioni_datadefinitiva.DataValiditaProgetto(CDate(DataReport.Text), Cd_Progetto) Then
 				MsgBox(S_NonElDate(), MsgBoxStyle.Critical)
 			End If
 			CaricaDcBitem()
