@@ -201,9 +201,9 @@ Partial Friend Class GestioneBustePagaLoco_14
 
         sql = sql & vbCrLf & " where T.idbusta=" & Id_Busta
         rrcd30.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-        If Not rrcd30.EOF Then
+        If Not rrcd30.EOF AndAlso rrcd30.RecordCount = 1 Then
             Eurodepositi.Text = FormatNumber(rrcd30.Fields("eurodepositi").Value, 2)
-        Else
+        ElseIf rrcd30.EOF Then
             Eurodepositi.Text = "0,00"
         End If
         rrcd30.Close()
