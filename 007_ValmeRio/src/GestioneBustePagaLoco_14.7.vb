@@ -279,8 +279,8 @@ Partial Friend Class GestioneBustePagaLoco_14
                 rrc.Fields("idconto").Value = F_AnticipiEspatriati()
                 rrc.Fields("IdGruppo").Value = Conto_Collegato(rrc.Fields("idconto").Value)
 
-                If Len("Pag. " & CampoDes.Text) < 61 Then
-                    rrc.Fields("Description").Value = "Pag. " & CampoDes.Text
+                If Len("Advance " & CampoDes.Text) < 61 Then
+                    rrc.Fields("Description").Value = "Advance " & CampoDes.Text
                 Else
                     rrc.Fields("Description").Value = Mid$("Advance " & CampoDes.Text, 1, 60)
                 End If
