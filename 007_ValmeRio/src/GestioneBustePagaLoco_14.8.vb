@@ -407,15 +407,15 @@ CalcoliStipendio:
                         ' "Debito" puts the charge on prelievi and any other text puts it on
                         ' depositi. In both cases this is the net row's side.
                         If Combo1.Text = "Debito" Then
-                            .Fields("europrelievi").Value = .Fields("europrelievi").Value + (Oneri0.Text + 0D) + (OneriOng0.Text + 0D)
+                            .Fields("europrelievi").Value = .Fields("europrelievi").Value + If(IsNt(Oneri0.Text), 0D, Oneri0.Text + 0D) + If(IsNt(OneriOng0.Text), 0D, OneriOng0.Text + 0D)
                         Else
-                            .Fields("eurodepositi").Value = .Fields("eurodepositi").Value + (Oneri0.Text + 0D) + (OneriOng0.Text + 0D)
+                            .Fields("eurodepositi").Value = .Fields("eurodepositi").Value + If(IsNt(Oneri0.Text), 0D, Oneri0.Text + 0D) + If(IsNt(OneriOng0.Text), 0D, OneriOng0.Text + 0D)
                         End If
                     Else
                         If Combo1.Text = "Debito" Then
-                            .Fields("importoprelievi").Value = .Fields("importoprelievi").Value + (Oneri0.Text + 0D) + (OneriOng0.Text + 0D)
+                            .Fields("importoprelievi").Value = .Fields("importoprelievi").Value + If(IsNt(Oneri0.Text), 0D, Oneri0.Text + 0D) + If(IsNt(OneriOng0.Text), 0D, OneriOng0.Text + 0D)
                         Else
-                            .Fields("importodepositi").Value = .Fields("importodepositi").Value + (Oneri0.Text + 0D) + (OneriOng0.Text + 0D)
+                            .Fields("importodepositi").Value = .Fields("importodepositi").Value + If(IsNt(Oneri0.Text), 0D, Oneri0.Text + 0D) + If(IsNt(OneriOng0.Text), 0D, OneriOng0.Text + 0D)
                         End If
                         .Fields("europrelievi").Value = Cambio(DcValuta.Text, .Fields("importoprelievi").value, DataReport.Text)
                         .Fields("eurodepositi").Value = Cambio(DcValuta.Text, .Fields("importodepositi").value, DataReport.Text)
@@ -501,15 +501,15 @@ CalcoliStipendio:
 
                     If C_Valuta = 1001 Then
                         If Combo1.Text = "Debito" Then
-                            .Fields("europrelievi").Value = .Fields("europrelievi").Value + (Oneri1.Text + 0D) + (OneriOng1.Text + 0D)
+                            .Fields("europrelievi").Value = .Fields("europrelievi").Value + If(IsNt(Oneri1.Text), 0D, Oneri1.Text + 0D) + If(IsNt(OneriOng1.Text), 0D, OneriOng1.Text + 0D)
                         Else
-                            .Fields("eurodepositi").Value = .Fields("eurodepositi").Value + (Oneri1.Text + 0D) + (OneriOng1.Text + 0D)
+                            .Fields("eurodepositi").Value = .Fields("eurodepositi").Value + If(IsNt(Oneri1.Text), 0D, Oneri1.Text + 0D) + If(IsNt(OneriOng1.Text), 0D, OneriOng1.Text + 0D)
                         End If
                     Else
                         If Combo1.Text = "Debito" Then
-                            .Fields("importoprelievi").Value = .Fields("importoprelievi").Value + (Oneri1.Text + 0D) + (OneriOng1.Text + 0D)
+                            .Fields("importoprelievi").Value = .Fields("importoprelievi").Value + If(IsNt(Oneri1.Text), 0D, Oneri1.Text + 0D) + If(IsNt(OneriOng1.Text), 0D, OneriOng1.Text + 0D)
                         Else
-                            .Fields("importodepositi").Value = .Fields("importodepositi").Value + (Oneri1.Text + 0D) + (OneriOng1.Text + 0D)
+                            .Fields("importodepositi").Value = .Fields("importodepositi").Value + If(IsNt(Oneri1.Text), 0D, Oneri1.Text + 0D) + If(IsNt(OneriOng1.Text), 0D, OneriOng1.Text + 0D)
                         End If
 
                         .Fields("europrelievi").Value = Cambio(DcValuta.Text, .Fields("importoprelievi").value, DataReport.Text)
@@ -598,15 +598,15 @@ CalcoliStipendio:
 
                     If C_Valuta = 1001 Then
                         If Combo1.Text = "Debito" Then
-                            .Fields("europrelievi").Value = .Fields("europrelievi").Value + (Oneri2.Text + 0D) + (OneriOng2.Text + 0D)
+                            .Fields("europrelievi").Value = .Fields("europrelievi").Value + If(IsNt(Oneri2.Text), 0D, Oneri2.Text + 0D) + If(IsNt(OneriOng2.Text), 0D, OneriOng2.Text + 0D)
                         Else
-                            .Fields("eurodepositi").Value = .Fields("eurodepositi").Value + (Oneri2.Text + 0D) + (OneriOng2.Text + 0D)
+                            .Fields("eurodepositi").Value = .Fields("eurodepositi").Value + If(IsNt(Oneri2.Text), 0D, Oneri2.Text + 0D) + If(IsNt(OneriOng2.Text), 0D, OneriOng2.Text + 0D)
                         End If
                     Else
                         If Combo1.Text = "Debito" Then
-                            .Fields("importoprelievi").Value = .Fields("importoprelievi").Value + (Oneri2.Text + 0D) + (OneriOng2.Text + 0D)
+                            .Fields("importoprelievi").Value = .Fields("importoprelievi").Value + If(IsNt(Oneri2.Text), 0D, Oneri2.Text + 0D) + If(IsNt(OneriOng2.Text), 0D, OneriOng2.Text + 0D)
                         Else
-                            .Fields("importodepositi").Value = .Fields("importodepositi").Value + (Oneri2.Text + 0D) + (OneriOng2.Text + 0D)
+                            .Fields("importodepositi").Value = .Fields("importodepositi").Value + If(IsNt(Oneri2.Text), 0D, Oneri2.Text + 0D) + If(IsNt(OneriOng2.Text), 0D, OneriOng2.Text + 0D)
                         End If
 
                         .Fields("europrelievi").Value = Cambio(DcValuta.Text, .Fields("importoprelievi").value, DataReport.Text)
@@ -696,15 +696,15 @@ CalcoliStipendio:
 
                     If C_Valuta = 1001 Then
                         If Combo1.Text = "Debito" Then
-                            .Fields("europrelievi").Value = .Fields("europrelievi").Value + (Oneri3.Text + 0D) + (OneriOng3.Text + 0D)
+                            .Fields("europrelievi").Value = .Fields("europrelievi").Value + If(IsNt(Oneri3.Text), 0D, Oneri3.Text + 0D) + If(IsNt(OneriOng3.Text), 0D, OneriOng3.Text + 0D)
                         Else
-                            .Fields("eurodepositi").Value = .Fields("eurodepositi").Value + (Oneri3.Text + 0D) + (OneriOng3.Text + 0D)
+                            .Fields("eurodepositi").Value = .Fields("eurodepositi").Value + If(IsNt(Oneri3.Text), 0D, Oneri3.Text + 0D) + If(IsNt(OneriOng3.Text), 0D, OneriOng3.Text + 0D)
                         End If
                     Else
                         If Combo1.Text = "Debito" Then
-                            .Fields("importoprelievi").Value = .Fields("importoprelievi").Value + (Oneri3.Text + 0D) + (OneriOng3.Text + 0D)
+                            .Fields("importoprelievi").Value = .Fields("importoprelievi").Value + If(IsNt(Oneri3.Text), 0D, Oneri3.Text + 0D) + If(IsNt(OneriOng3.Text), 0D, OneriOng3.Text + 0D)
                         Else
-                            .Fields("importodepositi").Value = .Fields("importodepositi").Value + (Oneri3.Text + 0D) + (OneriOng3.Text + 0D)
+                            .Fields("importodepositi").Value = .Fields("importodepositi").Value + If(IsNt(Oneri3.Text), 0D, Oneri3.Text + 0D) + If(IsNt(OneriOng3.Text), 0D, OneriOng3.Text + 0D)
                         End If
                         .Fields("europrelievi").Value = Cambio(DcValuta.Text, .Fields("importoprelievi").value, DataReport.Text)
                         .Fields("eurodepositi").Value = Cambio(DcValuta.Text, .Fields("importodepositi").value, DataReport.Text)
@@ -791,15 +791,15 @@ CalcoliStipendio:
 
                     If C_Valuta = 1001 Then
                         If Combo1.Text = "Debito" Then
-                            .Fields("europrelievi").Value = .Fields("europrelievi").Value + (Oneri4.Text + 0D) + (OneriOng4.Text + 0D)
+                            .Fields("europrelievi").Value = .Fields("europrelievi").Value + If(IsNt(Oneri4.Text), 0D, Oneri4.Text + 0D) + If(IsNt(OneriOng4.Text), 0D, OneriOng4.Text + 0D)
                         Else
-                            .Fields("eurodepositi").Value = .Fields("eurodepositi").Value + (Oneri4.Text + 0D) + (OneriOng4.Text + 0D)
+                            .Fields("eurodepositi").Value = .Fields("eurodepositi").Value + If(IsNt(Oneri4.Text), 0D, Oneri4.Text + 0D) + If(IsNt(OneriOng4.Text), 0D, OneriOng4.Text + 0D)
                         End If
                     Else
                         If Combo1.Text = "Debito" Then
-                            .Fields("importoprelievi").Value = .Fields("importoprelievi").Value + (Oneri4.Text + 0D) + (OneriOng4.Text + 0D)
+                            .Fields("importoprelievi").Value = .Fields("importoprelievi").Value + If(IsNt(Oneri4.Text), 0D, Oneri4.Text + 0D) + If(IsNt(OneriOng4.Text), 0D, OneriOng4.Text + 0D)
                         Else
-                            .Fields("importodepositi").Value = .Fields("importodepositi").Value + (Oneri4.Text + 0D) + (OneriOng4.Text + 0D)
+                            .Fields("importodepositi").Value = .Fields("importodepositi").Value + If(IsNt(Oneri4.Text), 0D, Oneri4.Text + 0D) + If(IsNt(OneriOng4.Text), 0D, OneriOng4.Text + 0D)
                         End If
                         .Fields("europrelievi").Value = Cambio(DcValuta.Text, .Fields("importoprelievi").value, DataReport.Text)
                         .Fields("eurodepositi").Value = Cambio(DcValuta.Text, .Fields("importodepositi").value, DataReport.Text)
@@ -1075,9 +1075,9 @@ CalcoliStipendio:
         CheckDifferenceNTransazione(iii, Id_SedeGlobale)
         P_AggiornaLoco(iii, Id_SedeGlobale)
         P_AggiornaNrPr(iii, Id_SedeGlobale)
-        ' Without Acconti the sub ends here. The Advance is then never posted either, because the
-        ' advance block further down is reachable only after a payment has been posted.
-        If IsNt(Acconti.Text) Then
+        ' Without Acconti and without Advance the sub ends here. With only Advance filled, the
+        ' payment block is skipped and the advance block further down still runs.
+        If IsNt(Acconti.Text) And IsNt(Advance.Text) Then
             Close_rrcd()
             Exit Sub
         End If
@@ -1091,8 +1091,8 @@ CalcoliStipendio:
         'Registrazione del pagamento
 
         If IsNt(Acconti.Text) = False Then
-            ' This block is always entered at this point, since an empty Acconti has already left
-            ' the sub. The payment pair gets its own number, shown in N_Pagamento.
+            ' This block is skipped when Acconti is empty and only the advance is to be posted.
+            ' The payment pair gets its own number, shown in N_Pagamento.
             AggiornaProgressivoPrimaNota(iii)
             N_Pagamento.Text = iii
 
@@ -1372,7 +1372,7 @@ CalcoliStipendio:
                 .Fields("dataTransazione").Value = Databusta.Text
                 .Fields("dataFattura").Value = Databusta.Text
 
-                If Len("Pag." & collaboratore & "  " & CampoDes.Text) < 61 Then
+                If Len("Advance " & collaboratore & " " & CampoDes.Text) < 61 Then
                     .Fields("Description").Value = "Advance " & collaboratore & " " & CampoDes.Text
                 Else
                     .Fields("Description").Value = Mid("Pag." & collaboratore & " " & CampoDes.Text, 1, 60)
