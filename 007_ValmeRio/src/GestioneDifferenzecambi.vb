@@ -72,6 +72,11 @@ Module GestioneDifferenzecambi
             Dim Anno2 As String
             Dim appDaTaInzio As Date
 
+            Anno2 = ""
+            appDaTaFine = Nothing
+            appDaTaInzio = Nothing
+            tasso = 0
+            numtasso = 0
             Anno2 = rrcd30.Fields("Periodo").Value
             ' The rate is read at 31 December of the group's year, and the update covers that
             ' whole calendar year.
@@ -403,9 +408,16 @@ L1:
                 sql += vbCrLf & ", eurodepositiInforEuro=round(importodepositi *10000/" & numtasso & " , 2)"
                 sql += vbCrLf & " Where "
 
-                ' As in Applica_InforEuroDifC, this rewrites all rows of the currency, so the last
-                ' group read for it sets the values.
-                sql += vbCrLf & " (idValuta =" & x & ")"
+                If (DataF <> 1) Then
+                    sql += vbCrLf & " (datatransazione "
+                Else
+                    sql += vbCrLf & "  (DataFattura "
+                End If
+                sql += vbCrLf & " between  " & StringaData(appDaTaInzio) & " and  " & StringaData(appDaTaFine) & ")"
+
+                ' This rewrites the rows of the currency in the group's year, in every project
+                ' and office.
+                sql += vbCrLf & " and (idValuta =" & x & ")"
 
                 cn.Execute(sql)
             End If
