@@ -57,9 +57,9 @@ Friend Class Gestione_AnalisiONG
 
         If IsDate(DataInizio.Text) = False Then DataInizio.Text = F_DataEsercizio
         With DataFine
-            ' Defaults the end date to 31 December of the start year, then selects it so that
-            ' typing replaces it.
-            .Text = DateSerial(Year(CDate(DataInizio.Text)), 12, 31)
+            ' When empty or not a date, defaults the end date to 31 December of the start year,
+            ' then selects it so that typing replaces it.
+            If IsNt(.Text) OrElse IsDate(.Text) = False Then .Text = DateSerial(Year(CDate(DataInizio.Text)), 12, 31)
             .Select(0, Len(.Text))
         End With
     End Sub
@@ -455,10 +455,10 @@ exit_:
         sql = sql & vbCrLf & " FROM EstraiDetRecuperiONG" & NomePc
         sql = sql & vbCrLf & " ORDER BY"
         sql = sql & vbCrLf & "    BudgetItem"
+        sql = sql & vbCrLf & "      ,TitoloBreve"
         sql = sql & vbCrLf & "      ,Titolo"
         sql = sql & vbCrLf & "      ,ContoReport"
         sql = sql & vbCrLf & "      ,NomeConto"
-        sql = sql & vbCrLf & "      ,TitoloBreve"
 
         ExportRsetInXls("A4", sql)
 
@@ -607,13 +607,14 @@ exit_:
         sql = sql & vbCrLf & ", CASE WHEN SUM(partitadoppia.EuroPrelievi) IS NULL THEN 0 Else SUM(partitadoppia.EuroPrelievi) END AS Storni"
 
         ' For each account, Progetti sums EuroPrelievi on rows with idprogettorendiconto above
-        ' 10000001 in the date range. This subquery has no branch filter; the C_sede condition
-        ' below applies only to the outer rows.
+        ' 10000001 in the date range. When a branch is chosen, this subquery applies the same
+        ' IdSedeCompetenza filter as the outer rows.
         sql = sql & vbCrLf & ", (SELECT CASE WHEN SUM( EuroPrelievi) IS NULL THEN 0 Else SUM( EuroPrelievi) END  AS Saldo"
         sql = sql & vbCrLf & "                FROM            partitadoppia AS P"
         sql = sql & vbCrLf & "                WHERE        (IDConto = partitadoppia.IDConto) "
         sql = sql & vbCrLf & "                AND (DataTransazione BETWEEN " & StringaData(DataInizio.Text) & "  AND " & StringaData(DataFine.Text) & ") "
         sql = sql & vbCrLf & "                AND (p.idprogettorendiconto > 10000001)"
+        If IsNt(C_sede) = False Then sql = sql & vbCrLf & "                AND (P.IdSedeCompetenza =" & C_sede & ")"
         sql = sql & vbCrLf & "                  AND "
         ' Leaves out whole transactions (same NumeroTransazione and idsede) that contain a line on
         ' the account returned by Id_contoChiusuraE.
