@@ -19,7 +19,7 @@ Partial Class Gestione_BudgetReportAndSALExtra
         ' example, "10" gives N_Start 9 and N_End 0.
         If Not IsNt(TextBox2.Text) Then
 
-            N_Start = TextBox1.Text + 0
+            N_Start = Val(TextBox1.Text)
             N_End = TextBox2.Text + 0
 
         ElseIf Not IsNt(TextBox1.Text) Then
