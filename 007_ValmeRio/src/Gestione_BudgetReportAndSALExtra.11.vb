@@ -160,10 +160,15 @@ Partial Friend Class Gestione_BudgetReportAndSALExtra
         On Error Resume Next
         ' The view name carries NomePc so each computer has its own view. The drop fails when the
         ' view does not exist yet, and Resume Next skips that error. Sorting is left to the outer
-        ' query below.
+        ' query below. The create goes through cn.Execute, as EseguiSqlComm would clear its error.
         EseguiSqlComm("drop view VisualizzaSal" & NomePc)
-        EseguiSqlComm("create view VisualizzaSal" & NomePc _
+        Err.Clear()
+        cn.Execute("create view VisualizzaSal" & NomePc _
                                 & " as (" & sql & ")")
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Sub
+        End If
         sql = "SELECT  TOP 100 PERCENT Bg.IDConto, "
         sql = sql & vbCrLf & "ContoReport, "
         sql = sql & vbCrLf & "NomeConto,"
