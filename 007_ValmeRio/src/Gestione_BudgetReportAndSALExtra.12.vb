@@ -80,12 +80,18 @@ RIPROVA:
 		sql = sql & vbCrLf & "  CambiInfoEuro.Fine,"
 		sql = sql & vbCrLf & "  CambiInfoEuro.Tasso"
 		sql = sql & vbCrLf & "  ORDER BY " & NomeContabilità & ".IdValuta,CambiInfoEuro.IsoValuta, CambiInfoEuro.Inizio"
+		Err.Clear()
 		
 		rrcd20.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 		
 		Passi = 0
 		Passo_attuale = 0
 		
+		
+		If Err.Number <> 0 Then
+			MsgBox(Err.Description)
+			GoTo AGGIORNABUDGET
+		End If
 		
 		If Not rrcd20.EOF Then
 			' Moving to the last row makes RecordCount available before the cursor returns to the
@@ -185,6 +191,8 @@ RIPROVA:
 			sql = " Update " & NomeContabilità & " set  "
 			sql = sql & vbCrLf & "  TassoCambio = TassoCambio /1000000"
 			sql = sql & vbCrLf & "  where "
+			sql = sql & vbCrLf & " (ReportLocked =0 or ReportLocked is null) "
+			sql = sql & vbCrLf & " and "
 			sql = sql & vbCrLf & "  (idprogettorendiconto = " & Id_Progetto
 			If S_Unione = True Then
 				sql = sql & Stringa_Unione
@@ -332,7 +340,14 @@ AGGIORNACONT:
 				sql = sql & vbCrLf & "  AND "
 				sql = sql & StringaData(Data_Giorno_Precedente)
 				sql = sql & vbCrLf & " ) "
-				sql = sql & vbCrLf & "  and "
+				sql = sql & vbCrLf & "  and ("
+				If DataRep = True Then
+					sql = sql & vbCrLf & "  DataReport "
+				Else
+					sql = sql & vbCrLf & "  datatransazione "
+				End If
+				sql = sql & vbCrLf & "  between " & StringaData(DataInizio.Text) & " and " & StringaData((DataFine.Text))
+				sql = sql & vbCrLf & " ) and "
 				sql = sql & vbCrLf & " (idValuta = 1001)"
 				EseguiSqlComm(sql)
 				
