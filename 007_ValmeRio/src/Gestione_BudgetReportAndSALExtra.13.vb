@@ -45,6 +45,7 @@ Partial Class Gestione_BudgetReportAndSALExtra
         sql = "Update " & NomeContabilità & " "
         sql = sql & vbCrLf & "  set DareRendiconto =ImportoDepositi " & " , AvereRendiconto=ImportoPrelievi, tassocambio=1  "
         sql = sql & vbCrLf & "  Where (idprogettorendiconto =" & Id_Progetto & " )"
+        sql = sql & vbCrLf & "  and (ReportLocked =0 or ReportLocked is null) "
         sql = sql & vbCrLf & "  and  idValuta = " & Id_Valuta
         sql = sql & vbCrLf & "  and "
         ' DataRep picks which date column the range filters on. In the later updates, a checked
@@ -194,7 +195,7 @@ Partial Class Gestione_BudgetReportAndSALExtra
             sql = sql & vbCrLf & " ) "
             sql = sql & vbCrLf & "  and "
             sql = sql & vbCrLf & " (idValuta = " & rrcd20.Fields("IdValuta").Value & " )"
-            sql = sql & vbCrLf & "  and (importodepositi > 999999999 OR importoprelievi > 999999999)"
+            sql = sql & vbCrLf & "  and (importodepositi >= 999999999 OR importoprelievi >= 999999999)"
 
             EseguiSqlComm(sql)
 
@@ -203,6 +204,8 @@ Partial Class Gestione_BudgetReportAndSALExtra
             sql = " Update " & NomeContabilità & " set  "
             sql = sql & vbCrLf & "   TassoCambio = TassoCambio / 1000000"
             sql = sql & vbCrLf & "  where "
+            sql = sql & vbCrLf & " (ReportLocked =0 or ReportLocked is null) "
+            sql = sql & vbCrLf & " and "
             sql = sql & vbCrLf & "  (idprogettorendiconto = " & Id_Progetto
             If S_Unione Then
                 sql = sql & Stringa_Unione
@@ -282,7 +285,9 @@ Fine:
         Conversione = Int(Math.Round(Conversione * 1000000, 0))
         'divido 
         sql = " Update " & NomeContabilità & " set  "
-        sql = sql & vbCrLf & "  TassoCambio = TassoCambio/1000000"
+        sql = sql & vbCrLf & "  AvereRendiconto = round(importoprelievi * 1000000/  (" & Conversione & "), 2),"
+        sql = sql & vbCrLf & "  DareRendiconto = round(importodepositi * 1000000/  (" & Conversione & "), 2)"
+        sql = sql & vbCrLf & " , TassoCambio = " & Conversione & " / 1000000.0"
         sql = sql & vbCrLf & "  where "
         sql = sql & vbCrLf & " (ReportLocked =0 or ReportLocked is null) "
         sql = sql & vbCrLf & " and "
