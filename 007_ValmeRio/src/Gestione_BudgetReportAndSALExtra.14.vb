@@ -87,7 +87,7 @@ Partial Friend Class Gestione_BudgetReportAndSALExtra
             GoTo saltino
         End If
         While Not rrcd20.EOF
-            Coe = rrcd20!TassoCambio
+            Coe = rrcd20!Tasso
             Rata = 1 / TassoUIC(DCValute.Text, rrcd20!Inizio)
             Coe = Coe * Rata
             If IsNt(Coe) Then Coe = 1
@@ -236,7 +236,9 @@ saltino:
             Do Until datai > DataFine.Text
                 Coe = 1
                 ' The rate is taken at the slice's start date and applied to the whole slice.
+                Rata = 0
                 Rata = 1 / TassoInforEuro(DCValute.Text, datai)
+                If Rata = 0 Then GoTo prossimoMese
                 Coe = Coe * Rata
                 If IsNt(Coe) Then Coe = 1
                 Coe = Int(Math.Round(Coe * 1000000, 0))
@@ -288,6 +290,7 @@ saltino:
                 sql = sql & vbCrLf & " ) and "
                 sql = sql & vbCrLf & " (idValuta = 1001)"
                 EseguiSqlComm(sql)
+prossimoMese:
                 ' The next slice starts on the 1st of the following month.
                 datai = DateSerial(Year(dataf), Month(dataf) + 1, 1)
                 dataf = DateSerial(Year(datai), Month(datai) + 1, 0)
