@@ -26,7 +26,7 @@ Partial Friend Class Gestione_BudgetReportAndSALExtra
         rrcd1.Open("select idprogetto from PartitaDoppiaExtra where idprogetto = " & Id_Progetto, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         If rrcd1.EOF = False Then MsgBox(S_InfoProgUsato)
         rrcd1.Close()
-        ' From here until the insert, a failing update or delete does not stop the routine.
+        ' From here until the delete, a failing update does not stop the routine.
         On Error Resume Next
         If MsgBox(S_AskRimpiazzo, MsgBoxStyle.Question + MsgBoxStyle.YesNo) = MsgBoxResult.No Then
             Exit Sub
@@ -34,6 +34,7 @@ Partial Friend Class Gestione_BudgetReportAndSALExtra
             ' Rows with ReportLocked NULL are set to 0 before the rows are copied.
             sql = "UPDATE PartitaDoppiaExtra  set ReportLocked=0 where ReportLocked IS NULL"
             cn.Execute(sql)
+            On Error GoTo errore_insert
 
 
             ' Replace rather than append. This delete and the insert below filter on the same
@@ -53,7 +54,7 @@ Partial Friend Class Gestione_BudgetReportAndSALExtra
 
             sql = sql & StringaData(DataInizio.Text)
             sql = sql & vbCrLf & "  and  " & StringaData(DataFine.Text)
-            EseguiSqlComm(sql)
+            cn.Execute(sql)
 
 
             sql = "INSERT INTO PartitaDoppiaExtra"
@@ -318,6 +319,7 @@ errore_insert:
         DataDef = DataStartElaborazioneCambi
 
         While IsNothing.IsNt(FineBk.Text) = False And IsNothing.IsNt(InizioBK.Text) = True
+            Exit While
         End While
 
         DataImport.Text = DataMaxProgetto
@@ -423,11 +425,11 @@ errore_caricamento:
                 DataRep = True
             End If
             If Option51.Checked = True Then DataRep = True
+            ' As in the button handlers, the view is built before resize and totals run.
+            CreaVista()
             Ridimensiona_riepilogo()
             Calcola_totali()
 
-            ' Unlike the button handlers, here totals and resize run before CreaVista.
-            CreaVista()
             VisualizzaFinanziari()
 
         End If
