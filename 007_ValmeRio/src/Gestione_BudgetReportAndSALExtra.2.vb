@@ -209,6 +209,7 @@ L0:
         ' Zero means F6 was pressed alone.
         Dim Shift As Short = eventArgs.KeyData \ &H10000
         If KeyCode = System.Windows.Forms.Keys.F6 And Shift = 0 Then
+            If IsDate(DataInizio.Text) = False Or IsDate(DataFine.Text) = False Then Exit Sub
             sql = " where idprogettorendiconto = " & Id_Progetto
             Dim Str1 As String = StringaLocoAltri(CDate(DataInizio.Text), CDate(DataFine.Text))
             Dim Str1Pos1 As Integer = InStr(1, StringaLocoAltri(CDate(DataInizio.Text), CDate(DataFine.Text)), "where", CompareMethod.Binary)
@@ -311,8 +312,8 @@ L0:
     End Sub
     Private Sub Command37_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command37.Click
         If IsNt(DCInterim.Text) = True Then Exit Sub
-        If IsNt(DataFine.Text) = True Then Exit Sub
-        If IsNt(DataInizio.Text) = True Then Exit Sub
+        If IsDate(DataFine.Text) = False Then Exit Sub
+        If IsDate(DataInizio.Text) = False Then Exit Sub
         ITA = "Hai applicato i tassi di cambio? " & vbCrLf & "bloccherò le registrazioni delle spese tra  " & DataInizio.Text & " e " & DataFine.Text & "!!!" & vbCrLf & "Sei sicuro?" & vbCrLf & "Non sarà più possibile modificarle!!!!!!"
         ENG = "Have you applied the right exchange rates? " & vbCrLf & "I Will lock your expenditures between " & DataInizio.Text & " and " & DataFine.Text & "!!!" & vbCrLf & "Are you sure ?" & vbCrLf & "Nobody will be able to modify them!!!!!!"
         ESP = "¿Ha aplicado los tipos de cambio correctas?" & vbCrLf & "Voy a bloquear sus rekords entre " & DataInizio.Text & " y " & DataFine.Text & "!!!" & vbCrLf & "Está seguro?" & vbCrLf & "Nadie podrá modificarlos !!!!!!"
