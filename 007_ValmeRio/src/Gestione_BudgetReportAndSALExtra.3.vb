@@ -131,8 +131,8 @@ Partial Friend Class Gestione_BudgetReportAndSALExtra
 						rs.MoveNext()
 					Loop 
 				End If
-				rs.Close()
 			End If
+			rs.Close()
 			FocusSheet("Filtri")
 			MyXl.Application.Cells.Select()
 			xlSheet.Range("A1").Activate()
@@ -213,7 +213,12 @@ Partial Friend Class Gestione_BudgetReportAndSALExtra
 		sql = sql & vbCrLf & " Select * from Stampasal where idprogetto = " & Id_Progetto
 		
 		sql = sql & vbCrLf & " )"
+		Err.Clear()
 		cn.Execute(sql)
+		If Err.Number <> 0 Then
+			MsgBox(Err.Description)
+			Exit Sub
+		End If
 		
 		Call AccessReport(Percorso_db, "ReportStampaSal", 2)
 	End Sub
