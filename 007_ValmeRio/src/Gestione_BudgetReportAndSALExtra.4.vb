@@ -89,6 +89,7 @@ Partial Friend Class Gestione_BudgetReportAndSALExtra
 			.PQuotaPartners.Text = FormatNumber(0, 2)
 			.Forfait0.Text = FormatNumber(0, 2)
 			.Forfait1.Text = FormatNumber(0, 2)
+			.PForfait.Text = FormatNumber(0, 2)
 			
 			.Introiti.Text = FormatNumber(0, 2)
 			.SaldoDisponibile.Text = FormatNumber(0, 2)
@@ -175,6 +176,7 @@ lbl1:
 		' movements form opens.
 		PosStart1 = DataGrid1.FirstDisplayedScrollingRowIndex
 		
+		Err.Clear()
 		PosDgv1 = DataGrid1.CurrentRow.Index
 		If Not IsNt(DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells(0).Value) Then
 			' Column 0 of the grid holds the account id.
@@ -182,6 +184,7 @@ lbl1:
 		Else
 			Exit Sub
 		End If
+		If Err.Number <> 0 Then Exit Sub
 		
 		If Not IsNt(Id_conto) Then
 			sql = " SELECT  * "
@@ -190,6 +193,7 @@ lbl1:
 			sql = sql & vbCrLf & "  ORDER BY DataReport"
 			sql = sql & vbCrLf & " , NumeroTransazione"
 			rrcd0.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+			If Err.Number <> 0 Then Exit Sub
 			
 			' The movements form opens only if the account has at least one row in the accounting
 			' table.
