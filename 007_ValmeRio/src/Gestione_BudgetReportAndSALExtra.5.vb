@@ -149,7 +149,7 @@ Err_Renamed:
 	Private Sub ExpLoco_KeyUp(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles ExpLoco.KeyUp
 		Dim KeyCode As Short = eventArgs.KeyCode
 		Dim Shift As Short = eventArgs.KeyData \ &H10000
-		If KeyCode = System.Windows.Forms.Keys.F6 And Shift = 0 Then
+		If KeyCode = System.Windows.Forms.Keys.F6 And Shift = 0 And IsDate(DataInizio.Text) And IsDate(DataFine.Text) Then
             ' Keeps the text from the first "inner join" to the end: with length 40 and "inner
             ' join" at 12, Mid takes 40 - 12 + 1 = 29 characters. The text must contain "inner
             ' join", otherwise InStr returns 0 and Mid fails.
@@ -378,6 +378,7 @@ Err_Renamed:
 		DataGrid3.Rows(0).Selected = False
 		Exit Sub
 Err_Renamed:
+		MsgBox(Err.Description)
 
 	End Sub
 
@@ -385,7 +386,7 @@ Err_Renamed:
         Dim KeyCode As Short = eventArgs.KeyCode
         Dim Shift As Short = eventArgs.KeyData \ &H10000
 
-        If KeyCode = System.Windows.Forms.Keys.F6 And Shift = 0 Then
+        If KeyCode = System.Windows.Forms.Keys.F6 And Shift = 0 And IsDate(DataInizio.Text) And IsDate(DataFine.Text) Then
             '5/2/2016 escludo gli incassi loco per lasciare solo i pagamenti loco
             Stringa = " inner join contatti on P.idcontatto=contatti.idcontatto "
             ' Same cut as ExpLoco but from the first "where", with this handler's own join to
