@@ -120,7 +120,8 @@ Partial Friend Class Gestione_BudgetReportAndSALExtra
         Dim RiCn As ADODB.Recordset
         Dim righe As Integer
 
-        ' CDate raises an error if either date box does not hold a valid date.
+        ' CDate below needs a valid date in both boxes, so without one the export stops here.
+        If Not IsDate(DataInizio.Text) Or Not IsDate(DataFine.Text) Then Exit Sub
         Anno = Year(CDate(DataInizio.Text))
         AnnoF = Year(CDate(DataFine.Text))
 
@@ -178,8 +179,8 @@ Partial Friend Class Gestione_BudgetReportAndSALExtra
 
 
 			End If
-			RiCn.Close()
 		End If
+		RiCn.Close()
 		FocusSheet("Filtri")
 		MyXl.Application.Cells.Select()
 		xlSheet.Range("A1").Activate()
