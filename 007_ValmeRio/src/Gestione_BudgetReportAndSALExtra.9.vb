@@ -427,6 +427,10 @@ Lsegnalibro:
 		' The report-date filter applies only when both cover dates are filled, and both must
 		' parse as dates for CDate.
 		If Not IsNt(DataInCover.Text) And Not IsNt(DataFinCover.Text) Then
+			If Not IsDate(DataInCover.Text) Or Not IsDate(DataFinCover.Text) Then
+				MsgBox(S_WrongDate)
+				Exit Sub
+			End If
 			sql = sql & VB.Chr(13) & VB.Chr(10) & " AND "
 			sql = sql & VB.Chr(13) & VB.Chr(10) & " partitadoppiaextra.Datareport between  " & StringaData(CDate(DataInCover.Text)) & " and " & StringaData(CDate(DataFinCover.Text))
 		End If
