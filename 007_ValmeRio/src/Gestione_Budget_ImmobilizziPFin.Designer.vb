@@ -604,7 +604,7 @@ Partial Class Gestione_Budget_ImmobilizziPFin
         'DcProcAcq
         '
         Me.DcProcAcq.FormattingEnabled = True
-        Me.DcProcAcq.Location = New System.Drawing.Point(89, 596)
+        Me.DcProcAcq.Location = New System.Drawing.Point(127, 736)
         Me.DcProcAcq.Margin = New System.Windows.Forms.Padding(4)
         Me.DcProcAcq.Name = "DcProcAcq"
         Me.DcProcAcq.Size = New System.Drawing.Size(353, 21)
