@@ -239,7 +239,7 @@ Friend Class Gestione_Budget_ImmobilizziPFin
 
     ''' <summary>
     ''' Rebuilds the grid from the database on every call. Other code depends on the column order of
-    ''' this SELECT: the header and width settings below address columns by index 0 to 12,
+    ''' this SELECT: the header and width settings below address columns by index 0 to 13,
     ''' DataGrid2_DoubleClick reads the id from Cells(0), and VisualizzaDettaglio reads cells by
     ''' name. Reordering or adding columns breaks all three. Valute, conti and elencosedi are inner
     ''' joins, so a row whose currency, account or site has no match does not appear. The payment
@@ -262,7 +262,8 @@ Friend Class Gestione_Budget_ImmobilizziPFin
         sql = sql & vbCrLf & " A.Tasso, "
         sql = sql & vbCrLf & " A.QuantitaBudget, "
         sql = sql & vbCrLf & " A.PrezzoBudget, "
-        sql = sql & vbCrLf & " conti.contoreport"
+        sql = sql & vbCrLf & " conti.contoreport, "
+        sql = sql & vbCrLf & " A.IdSede AS idsede"
         sql = sql & vbCrLf & " FROM ProgettiDettaglioimmobilizzi as A left JOIN  CondizioniPagamento "
         sql = sql & vbCrLf & " ON A.IdPagamento = CondizioniPagamento.IDPagamento "
         sql = sql & vbCrLf & " INNER JOIN valute ON A.IdValuta = valute.Id "
@@ -325,6 +326,7 @@ Friend Class Gestione_Budget_ImmobilizziPFin
             .Columns(10).Width = 120
             .Columns(11).Width = 120
             .Columns(12).Width = 350
+            .Columns(13).Visible = False
 
             .Columns(11).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
             .Columns(10).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
@@ -417,15 +419,15 @@ Friend Class Gestione_Budget_ImmobilizziPFin
 
     ''' <summary>
     ''' Produces three results. The first is the per-account total from the database, where each row
-    ''' adds quantity*price/rate. The second is the overall total, where each row adds
+    ''' adds quantity*price*rate. The second is the overall total, where each row adds
     ''' quantity*price*rate. The third is the totals of the entry being edited. Example for the
     ''' entry: quantity 4, price 250 and rate 1.1 give TotaleBudget 1000.00 and TotaleEuro 1100.00.
-    ''' The same row adds about 909.09 to the per-account figure.
+    ''' The same row adds 1100.00 to the per-account figure.
     ''' </summary>
     Private Sub Calcola_totali()
 
         If Not (IsNt(C_BItem)) Then
-            TblInput = "SELECT sum(B.QuantitaBudget*B.PrezzoBudget/B.Tasso) AS SommaDiExpenses_1_1 FROM progettidettaglioimmobilizzi as B where idconto = " & C_BItem
+            TblInput = "SELECT sum(B.QuantitaBudget*B.PrezzoBudget*B.Tasso) AS SommaDiExpenses_1_1 FROM progettidettaglioimmobilizzi as B where idconto = " & C_BItem
 
             rrcd0.Open(TblInput, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
@@ -460,7 +462,7 @@ Friend Class Gestione_Budget_ImmobilizziPFin
         End If
 
         If Not (IsNt(CalcolaTotaleBudget)) Then
-            If Not (IsNt(StartDate)) Then
+            If Not (IsNt(StartDate.Text)) Then
                 ' The procedure is chosen from the total before the exchange rate is applied.
                 ' Today's date is passed only on the else path.
                 C_Procedura = F_Procedura(CalcolaTotaleBudget, "Euro", StartDate.Text, 1, "ONG")
@@ -482,8 +484,8 @@ Friend Class Gestione_Budget_ImmobilizziPFin
 
 
     ''' <summary>
-    ''' Clears ids and amounts for the next entry. StartDate, the site and the rate are left as they
-    ''' are, so consecutive entries reuse them.
+    ''' Clears ids and amounts for the next entry. StartDate and the site are left as they are, so
+    ''' consecutive entries reuse them. The currency returns to 1001 with rate 1.
     ''' </summary>
     Private Sub AzzeraDettaglio()
 
@@ -491,6 +493,8 @@ Friend Class Gestione_Budget_ImmobilizziPFin
         C_BItem = 0
         C_Pagamento = 0
         C_Valuta = 1001
+        DataCombo4.Text = CaricaValore("valute", "descrizione", "id", C_Valuta)
+        Tasso.Text = FormatNumber(1, 6)
         QuantitaBudget.Text = 0
         PrezzoBudget.Text = 0
         ToaleEuro.Text = 0
