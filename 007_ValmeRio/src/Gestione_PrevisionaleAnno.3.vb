@@ -30,7 +30,7 @@ Partial Friend Class Gestione_PrevisionaleAnno
 
         On Error Resume Next
         'categoria conto ONG
-        CaricaCB(DCTipoContributo, "SELECT IdTipoContributo, TipoContributo From tipocontributo where IdTipoContributo=1 or  IdTipoContributo= 7 or  IdTipoContributo= 2 or  IdTipoContributo= 7  ORDER BY TipoContributo", "TipoContributo", "IdTipoContributo")
+        CaricaCB(DCTipoContributo, "SELECT IdTipoContributo, TipoContributo From tipocontributo where IdTipoContributo=1 or  IdTipoContributo= 7 or  IdTipoContributo= 2 or  IdTipoContributo= 3  ORDER BY TipoContributo", "TipoContributo", "IdTipoContributo")
         On Error Resume Next
 
         C_Conto = 0
@@ -146,6 +146,7 @@ Resume Next
 
     Private Sub DataGridAtt_DoubleClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DataGridAtt.DoubleClick
 
+        If DataGridAtt.CurrentRow Is Nothing Then Exit Sub
         On Error Resume Next
         ' Rows without an IdAutonumber, such as an empty or new row, are ignored on double-click.
         If Not IsNt(DataGridAtt.Rows.Item(DataGridAtt.CurrentRow.Index).Cells("IdAutonumber").Value) Then
@@ -181,11 +182,12 @@ Resume Next
             PosStartt = DataGridAtt.FirstDisplayedScrollingRowIndex
             PosDgvt = 0
             PosDgvt = DataGridAtt.CurrentRow.Index
-            ' Selecting row 0 does not move CurrentRow, so C_Autonumber below is read from the row
-            ' that was current.
+            ' Row 0 is made current, as selecting it alone does not move CurrentRow, from which
+            ' the detail below is read. Column 2 is the first visible one.
+            DataGridAtt.CurrentCell = DataGridAtt.Rows(0).Cells(2)
             DataGridAtt.Rows(0).Selected = True
 
-            C_Autonumber = CDbl(DataGridAtt.Rows.Item(DataGridAtt.CurrentRow.Index).Cells("IdAutonumber").Value)
+            C_Autonumber = CDbl(DataGridAtt.Rows.Item(0).Cells("IdAutonumber").Value)
 
             Call VisualizzaDettaglio()
             Call Visualizza_Budget()
@@ -286,8 +288,8 @@ Resume Next
 
         rrcd0.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
-        ' On an empty result or a null sum, TotaleBudget is not touched and keeps whatever total
-        ' it showed before.
+        ' On an empty result or a null sum, TotaleBudget is left blank.
+        TotaleBudget.Text = ""
         If Not rrcd0.EOF Then
             ' The SQL already casts to decimal(18,2); FormatNumber adds grouping and keeps 2
             ' decimals.
