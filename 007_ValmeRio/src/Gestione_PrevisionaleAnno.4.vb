@@ -5,16 +5,16 @@ Partial Class Gestione_PrevisionaleAnno
         Dim riga1#
         Dim passo#
         Dim perc#
-        Dim tass As Integer
+        Dim tass As Long
         Dim tfield As Field
         Dim tfieldValuta As Field
         Dim idv$
         Dim ada As Object
         Dim tsk#
 
-        ' From here until the handler is switched on inside the third loop, any failing query,
-        ' update or rate lookup is skipped silently and the next line runs.
-        On Error Resume Next
+        ' From here on, any failing query, update or rate lookup is reported by the handler
+        ' and the next line runs.
+        On Error GoTo errore
         ' Null or zero rates become 1 before the recalculation. Rows with idValuta of 1001 or
         ' less, and rows whose year and currency are not matched below, keep that 1 unless the
         ' last block changes them. personale is not part of this reset.
@@ -75,8 +75,8 @@ Partial Class Gestione_PrevisionaleAnno
                 EseguiSqlComm(sql)
 
                 ' Between the scaled update and this division the rows hold the rate a million
-                ' times too large. If this statement fails they stay that way, because errors are
-                ' skipped here.
+                ' times too large. If this statement fails they stay that way, because the handler
+                ' only reports the error and carries on.
                 sql = "update previsionaleanno set tasso =  Tasso /1000000  where anno = " & .Fields("Anno").Value & _
                 " and idValuta = " & .Fields("IdValuta").Value
 
