@@ -239,11 +239,14 @@ Partial Friend Class Gestione_PrevisionaleAnno
 
         DataGridAtt.Rows(PosDgvt).Selected = False
         Exit Sub
-' After showing the message, execution goes on with the next statement, so the layout steps still
-' run after a failed load.
+' After showing the message, the connection is closed and the layout steps are skipped
+' after a failed load.
 Errore:
         MsgBox(Err.Description)
-        Resume Next
+        Resume Chiudi
+Chiudi:
+        On Error Resume Next
+        Cs_close(cs, Command0t)
 
 
     End Sub
