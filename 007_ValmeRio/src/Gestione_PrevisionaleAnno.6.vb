@@ -154,9 +154,10 @@ Partial Friend Class Gestione_PrevisionaleAnno
         sql = sql & vbCrLf & " A.Mese11+ "
         sql = sql & vbCrLf & " A.Mese12) as Totale "
         sql = sql & vbCrLf & " from previsionaleanno A"
-        ' Earlier years only, for the same account, office and currency as the selected row. The
+        ' Earlier years only, for the same project, account, office and currency as the selected row. The
         ' later-years query below uses the same filter with anno greater than the year.
         sql = sql & vbCrLf & " where anno < " & CLng(anno.Text)
+        sql = sql & vbCrLf & " and idproposta = " & Id_Progetto
         sql = sql & vbCrLf & " and idconto = " & C_Conto
         sql = sql & vbCrLf & " and idsedecompetenza  = " & C_SedeCompetenza
         sql = sql & vbCrLf & " and idValuta  = " & C_Valuta
@@ -195,6 +196,7 @@ Partial Friend Class Gestione_PrevisionaleAnno
         sql = sql & vbCrLf & " A.Mese12) as Totale "
         sql = sql & vbCrLf & " from previsionaleanno A"
         sql = sql & vbCrLf & " where anno > " & CLng(anno.Text)
+        sql = sql & vbCrLf & " and idproposta = " & Id_Progetto
         sql = sql & vbCrLf & " and idconto = " & C_Conto
         sql = sql & vbCrLf & " and idsedecompetenza  = " & C_SedeCompetenza
         sql = sql & vbCrLf & " and idValuta  = " & C_Valuta
