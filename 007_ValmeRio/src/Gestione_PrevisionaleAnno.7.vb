@@ -220,8 +220,7 @@ Partial Friend Class Gestione_PrevisionaleAnno
 				TblOutput = "select * from Previsionaleanno"
 			End If
 			rrcd1.Open(TblOutput, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
-			' From here on, any error skips the failing statement and carries on with the next
-			' one.
+			' Until the row is written, any error cancels the pending write and stops the save.
 			On Error GoTo L0
 			If Not IsNt(C_Autonumber) Then
 				rrcd1.MoveFirst()
@@ -245,6 +244,7 @@ Partial Friend Class Gestione_PrevisionaleAnno
 			rrcd1.Fields("idsedecompetenza").Value = C_SedeCompetenza
 			rrcd1.Update()
 			Close_rrcd()
+			On Error Resume Next
 			
 			AzzeraDettaglio()
 			Calcola_totali()
@@ -262,7 +262,12 @@ Partial Friend Class Gestione_PrevisionaleAnno
 			
 			Exit Sub
 L0: 
-			Resume Next
+			MsgBox(Err.Description)
+			Resume L1
+L1: 
+			On Error Resume Next
+			rrcd1.CancelUpdate()
+			rrcd1.Close()
 		End If
 	End Sub
 	
@@ -270,7 +275,8 @@ L0:
 		If IsNt(DCAttivita.Text) Then
 			Exit Sub
 		End If
-		
+		' Empty month and carry-over boxes are written back as zero first, as a confirmed month does.
+		TotAnnuo()
 		
 		' When C_Autonumber matches no row, including 0, the recordset is at EOF and a new row is
 		' added.
@@ -317,6 +323,7 @@ L0:
 		rrcd1.Update()
 		
 		rrcd1.Close()
+		On Error Resume Next
 		' Clearing the account and row id makes the next save insert a new row instead of
 		' overwriting this one.
 		C_Conto = 0
@@ -326,7 +333,12 @@ L0:
 		
 		Exit Sub
 L0: 
-		Resume Next
+		MsgBox(Err.Description)
+		Resume L1
+L1: 
+		On Error Resume Next
+		rrcd1.CancelUpdate()
+		rrcd1.Close()
 	End Sub
 	
 	Private Sub Mese0_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Mese0.Enter
