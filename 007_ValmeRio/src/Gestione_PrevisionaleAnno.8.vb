@@ -283,7 +283,7 @@ Partial Friend Class Gestione_PrevisionaleAnno
     ''' </summary>
     Private Sub TotAnnuo()
         'Se non c'è dato sul mese metto 0 per poterci fare le operazioni
-        On Error Resume Next
+        On Error GoTo ErrTotAnnuo
 
         If IsNt(Mese0.Text) Then
             ' This placeholder hard-codes a comma as decimal separator, while FormatNumber in the
@@ -357,6 +357,10 @@ Partial Friend Class Gestione_PrevisionaleAnno
         ' the final sum. Example: twelve months of 100, Precedente 50 and Successivo 25 give 1275,
         ' shown with two decimals.
         TotaleAnno.Text = FormatNumber(CDbl(TotaleAnno.Text) + 0 + (CDbl(Mese11.Text) + 0), 2)
+        Exit Sub
+ErrTotAnnuo:
+        MsgBox("Importo non numerico: il totale annuo non comprende questo valore." & vbCrLf & Err.Description, MsgBoxStyle.Exclamation)
+        Resume Next
     End Sub
 
 #End Region
