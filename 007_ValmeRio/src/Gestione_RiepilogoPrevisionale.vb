@@ -62,6 +62,7 @@ Friend Class Gestione_RiepilogoPrevisionale
 
         If VerificaBudgetNome(VariabiliComuni.Nome_tabella) = False Then
             MsgBox(S_NoBudget)
+            Exit Sub
         End If
 
         TraduciFormGestione_RiepilogoPrevisionale()
@@ -174,9 +175,9 @@ Friend Class Gestione_RiepilogoPrevisionale
             Case "EN"
                 Label8.Text = "Currency"
             Case "ES"
-                Label8.Text = "Moeda"
-            Case "PO"
                 Label8.Text = "Divisa"
+            Case "PO"
+                Label8.Text = "Moeda"
             Case "FR"
                 Label8.Text = "Devise"
             Case Else
