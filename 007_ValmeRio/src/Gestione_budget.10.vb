@@ -9,7 +9,7 @@ Partial Class Gestione_budget
         Dim rs_1 As New ADODB.Recordset, rs_2 As New ADODB.Recordset
         Dim i_cont As Double
         i_cont = 0
-        On Error Resume Next
+        On Error GoTo errori
         Me.Text83.Text = FormatNumber(0, 2, TriState.True, TriState.True)
         Me.SaldoBudget.Text = FormatNumber(0, 2, TriState.True, TriState.True)
         With rs_1
@@ -119,7 +119,7 @@ Partial Class Gestione_budget
         If Not IsNt(Me.s_budgetapproved.Text) Then
             ' RealRate is the undivided sum over the divided one: 120000 / 100000 = 1.20000. With
             ' currency 1001 both fields hold the same sum, so the rate is 1.00000.
-            Me.RealRate.Text = FormatNumber((CDbl(Me.s_budgetapprovedValuta.Text) + 0) / CDbl(Me.s_budgetapproved.Text), 5)
+            If CDbl(Me.s_budgetapproved.Text) <> 0 Then Me.RealRate.Text = FormatNumber((CDbl(Me.s_budgetapprovedValuta.Text) + 0) / CDbl(Me.s_budgetapproved.Text), 5)
         End If
         'calcolo le voci--------
         If F_ValutaReport(C_Progetto) = 1001 Then
@@ -240,17 +240,17 @@ Partial Class Gestione_budget
             Me.PercAltri.Text = FormatNumber(0, 4)
             ' The share is divided by the shown budget, which may have been divided by the budget
             ' rate: 15000 / 100000 * 100 = 15.0000.
-            Me.PercAltri.Text = FormatNumber(((CDbl(Me.TotaleAltri.Text) + 0) / (CDbl(Me.s_budgetapproved.Text) + 0)) * 100, 4)
+            If CDbl(Me.s_budgetapproved.Text) <> 0 Then Me.PercAltri.Text = FormatNumber(((CDbl(Me.TotaleAltri.Text) + 0) / (CDbl(Me.s_budgetapproved.Text) + 0)) * 100, 4)
         End If
         '------------------------
         If Not IsNt(Me.s_budgetapproved.Text) Then
             Me.PercOng.Text = FormatNumber(0, 4)
-            Me.PercOng.Text = FormatNumber(((CDbl(Me.TotaleOcontribution.Text) + 0) / (CDbl(Me.s_budgetapproved.Text) + 0)) * 100, 4)
+            If CDbl(Me.s_budgetapproved.Text) <> 0 Then Me.PercOng.Text = FormatNumber(((CDbl(Me.TotaleOcontribution.Text) + 0) / (CDbl(Me.s_budgetapproved.Text) + 0)) * 100, 4)
         End If
         '------------------------
         If Not IsNt(Me.s_budgetapproved.Text) Then
             Me.PercPart.Text = FormatNumber(0, 4)
-            Me.PercPart.Text = FormatNumber(((CDbl(Me.TotalePcontribution.Text) + 0) / (CDbl(Me.s_budgetapproved.Text) + 0)) * 100, 4)
+            If CDbl(Me.s_budgetapproved.Text) <> 0 Then Me.PercPart.Text = FormatNumber(((CDbl(Me.TotalePcontribution.Text) + 0) / (CDbl(Me.s_budgetapproved.Text) + 0)) * 100, 4)
         End If
         '-------------------------------
         If IsNt(Me.QuotaAltri.Text) Then
