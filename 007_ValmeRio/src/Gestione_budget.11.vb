@@ -127,9 +127,8 @@ L0:
 
             End While
 
-            rrcd0.Close()
-
         End If
+        rrcd0.Close()
 
         BudgetApproved.ReadOnly = False
 
@@ -200,14 +199,14 @@ L1:
 
             ' Pass one: the end date is before this period's date, so the period's budget is
             ' locked.
-            If rrcd2.Fields("iddateend").Value < CDate(Uno.Text) Then
+            If IsDate(Uno.Text) AndAlso rrcd2.Fields("iddateend").Value < CDate(Uno.Text) Then
                 Budget_1_1.BackColor = System.Drawing.ColorTranslator.FromOle(&H99FFFF)
                 Budget_1_1.Enabled = True
                 Budget_1_1.ReadOnly = True
                 Colonne_Renamed = 1
             End If
 
-            If rrcd2.Fields("iddateend").Value < CDate(Due.Text) Then
+            If IsDate(Due.Text) AndAlso rrcd2.Fields("iddateend").Value < CDate(Due.Text) Then
                 Budget_2_1.BackColor = System.Drawing.ColorTranslator.FromOle(&H99FFFF)
                 Budget_2_1.Enabled = True
                 Budget_2_1.ReadOnly = True
@@ -215,56 +214,56 @@ L1:
             End If
 
 
-            If rrcd2.Fields("iddateend").Value < CDate(Tre.Text) Then
+            If IsDate(Tre.Text) AndAlso rrcd2.Fields("iddateend").Value < CDate(Tre.Text) Then
                 Budget_1_2.BackColor = System.Drawing.ColorTranslator.FromOle(&H99FFFF)
                 Budget_1_2.Enabled = True
                 Budget_1_2.ReadOnly = True
                 Colonne_Renamed = 2
             End If
 
-            If rrcd2.Fields("iddateend").Value < CDate(Quattro.Text) Then
+            If IsDate(Quattro.Text) AndAlso rrcd2.Fields("iddateend").Value < CDate(Quattro.Text) Then
                 Budget_2_2.BackColor = System.Drawing.ColorTranslator.FromOle(&H99FFFF)
                 Budget_2_2.Enabled = True
                 Budget_2_2.ReadOnly = True
                 Colonne_Renamed = 3
             End If
 
-            If rrcd2.Fields("iddateend").Value < CDate(Cinque.Text) Then
+            If IsDate(Cinque.Text) AndAlso rrcd2.Fields("iddateend").Value < CDate(Cinque.Text) Then
                 Budget_1_3.BackColor = System.Drawing.ColorTranslator.FromOle(&H99FFFF)
                 Budget_1_3.Enabled = True
                 Budget_1_3.ReadOnly = True
                 Colonne_Renamed = 4
             End If
 
-            If rrcd2.Fields("iddateend").Value < CDate(Sei.Text) Then
+            If IsDate(Sei.Text) AndAlso rrcd2.Fields("iddateend").Value < CDate(Sei.Text) Then
                 Budget_2_3.BackColor = System.Drawing.ColorTranslator.FromOle(&H99FFFF)
                 Budget_2_3.Enabled = True
                 Budget_2_3.ReadOnly = True
                 Colonne_Renamed = 5
             End If
 
-            If rrcd2.Fields("iddateend").Value < CDate(Sette.Text) Then
+            If IsDate(Sette.Text) AndAlso rrcd2.Fields("iddateend").Value < CDate(Sette.Text) Then
                 Budget_1_4.BackColor = System.Drawing.ColorTranslator.FromOle(&H99FFFF)
                 Budget_1_4.Enabled = True
                 Budget_1_4.ReadOnly = True
                 Colonne_Renamed = 6
             End If
 
-            If rrcd2.Fields("iddateend").Value < CDate(Otto.Text) Then
+            If IsDate(Otto.Text) AndAlso rrcd2.Fields("iddateend").Value < CDate(Otto.Text) Then
                 Budget_2_4.BackColor = System.Drawing.ColorTranslator.FromOle(&H99FFFF)
                 Budget_2_4.Enabled = True
                 Budget_2_4.ReadOnly = True
                 Colonne_Renamed = 7
             End If
 
-            If rrcd2.Fields("iddateend").Value < CDate(Nove.Text) Then
+            If IsDate(Nove.Text) AndAlso rrcd2.Fields("iddateend").Value < CDate(Nove.Text) Then
                 Budget_1_5.BackColor = System.Drawing.ColorTranslator.FromOle(&H99FFFF)
                 Budget_1_5.Enabled = True
                 Budget_1_5.ReadOnly = True
                 Colonne_Renamed = 8
             End If
 
-            If rrcd2.Fields("iddateend").Value < CDate(Dieci.Text) Then
+            If IsDate(Dieci.Text) AndAlso rrcd2.Fields("iddateend").Value < CDate(Dieci.Text) Then
                 Budget_2_5.BackColor = System.Drawing.ColorTranslator.FromOle(&H99FFFF)
                 Budget_2_5.Enabled = True
                 Budget_2_5.ReadOnly = True
@@ -299,70 +298,70 @@ L1:
 
             ' Pass two: the period whose date equals the end date is reopened, even if pass one
             ' locked it.
-            If rrcd2.Fields("iddateend").Value = CDate(Uno.Text) Then
+            If IsDate(Uno.Text) AndAlso rrcd2.Fields("iddateend").Value = CDate(Uno.Text) Then
                 Budget_1_1.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
                 Budget_1_1.Enabled = True
                 Budget_1_1.ReadOnly = False
                 Colonne_Renamed = 1
             End If
 
-            If rrcd2.Fields("iddateend").Value = CDate(Due.Text) Then
+            If IsDate(Due.Text) AndAlso rrcd2.Fields("iddateend").Value = CDate(Due.Text) Then
                 Budget_2_1.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
                 Budget_2_1.Enabled = True
                 Budget_2_1.ReadOnly = False
                 Colonne_Renamed = 2
             End If
 
-            If rrcd2.Fields("iddateend").Value = CDate(Tre.Text) Then
+            If IsDate(Tre.Text) AndAlso rrcd2.Fields("iddateend").Value = CDate(Tre.Text) Then
                 Budget_1_2.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
                 Budget_1_2.Enabled = True
                 Budget_1_2.ReadOnly = False
                 Colonne_Renamed = 3
             End If
 
-            If rrcd2.Fields("iddateend").Value = CDate(Quattro.Text) Then
+            If IsDate(Quattro.Text) AndAlso rrcd2.Fields("iddateend").Value = CDate(Quattro.Text) Then
                 Budget_2_2.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
                 Budget_2_2.Enabled = True
                 Budget_2_2.ReadOnly = False
                 Colonne_Renamed = 4
             End If
 
-            If rrcd2.Fields("iddateend").Value = CDate(Cinque.Text) Then
+            If IsDate(Cinque.Text) AndAlso rrcd2.Fields("iddateend").Value = CDate(Cinque.Text) Then
                 Budget_1_3.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
                 Budget_1_3.Enabled = True
                 Budget_1_3.ReadOnly = False
                 Colonne_Renamed = 5
             End If
 
-            If rrcd2.Fields("iddateend").Value = CDate(Sei.Text) Then
+            If IsDate(Sei.Text) AndAlso rrcd2.Fields("iddateend").Value = CDate(Sei.Text) Then
                 Budget_2_3.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
                 Budget_2_3.Enabled = True
                 Budget_2_3.ReadOnly = False
                 Colonne_Renamed = 6
             End If
 
-            If rrcd2.Fields("iddateend").Value = CDate(Sette.Text) Then
+            If IsDate(Sette.Text) AndAlso rrcd2.Fields("iddateend").Value = CDate(Sette.Text) Then
                 Budget_1_4.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
                 Budget_1_4.Enabled = True
                 Budget_1_4.ReadOnly = False
                 Colonne_Renamed = 7
             End If
 
-            If rrcd2.Fields("iddateend").Value = CDate(Otto.Text) Then
+            If IsDate(Otto.Text) AndAlso rrcd2.Fields("iddateend").Value = CDate(Otto.Text) Then
                 Budget_2_4.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
                 Budget_2_4.Enabled = True
                 Budget_2_4.ReadOnly = False
                 Colonne_Renamed = 8
             End If
 
-            If rrcd2.Fields("iddateend").Value = CDate(Nove.Text) Then
+            If IsDate(Nove.Text) AndAlso rrcd2.Fields("iddateend").Value = CDate(Nove.Text) Then
                 Budget_1_5.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
                 Budget_1_5.Enabled = True
                 Budget_1_5.ReadOnly = False
                 Colonne_Renamed = 9
             End If
 
-            If rrcd2.Fields("iddateend").Value = CDate(Dieci.Text) Then
+            If IsDate(Dieci.Text) AndAlso rrcd2.Fields("iddateend").Value = CDate(Dieci.Text) Then
                 Budget_2_5.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
                 Budget_2_5.Enabled = True
                 Budget_2_5.ReadOnly = False
@@ -399,70 +398,70 @@ L1:
                 ' Pass three applies only when an extension date exists. Each period on or before
                 ' the extension date is unlocked, and that includes periods pass one locked for
                 ' falling after the end date.
-                If rrcd2.Fields("IdDateProroga").Value > CDate(Uno.Text) Or rrcd2.Fields("IdDateProroga").Value = CDate(Uno.Text) Then
+                If IsDate(Uno.Text) AndAlso (rrcd2.Fields("IdDateProroga").Value > CDate(Uno.Text) Or rrcd2.Fields("IdDateProroga").Value = CDate(Uno.Text)) Then
                     Budget_1_1.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
                     Budget_1_1.Enabled = True
                     Budget_1_1.ReadOnly = False
                     Colonne_Renamed = 2
                 End If
 
-                If rrcd2.Fields("IdDateProroga").Value > CDate(Due.Text) Or rrcd2.Fields("IdDateProroga").Value = CDate(Due.Text) Then
+                If IsDate(Due.Text) AndAlso (rrcd2.Fields("IdDateProroga").Value > CDate(Due.Text) Or rrcd2.Fields("IdDateProroga").Value = CDate(Due.Text)) Then
                     Budget_2_1.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
                     Budget_2_1.Enabled = True
                     Budget_2_1.ReadOnly = False
                     Colonne_Renamed = 3
                 End If
 
-                If rrcd2.Fields("IdDateProroga").Value > CDate(Tre.Text) Or rrcd2.Fields("IdDateProroga").Value = CDate(Tre.Text) Then
+                If IsDate(Tre.Text) AndAlso (rrcd2.Fields("IdDateProroga").Value > CDate(Tre.Text) Or rrcd2.Fields("IdDateProroga").Value = CDate(Tre.Text)) Then
                     Budget_1_2.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
                     Budget_1_2.Enabled = True
                     Budget_1_2.ReadOnly = False
                     Colonne_Renamed = 4
                 End If
 
-                If rrcd2.Fields("IdDateProroga").Value > CDate(Quattro.Text) Or rrcd2.Fields("IdDateProroga").Value = CDate(Quattro.Text) Then
+                If IsDate(Quattro.Text) AndAlso (rrcd2.Fields("IdDateProroga").Value > CDate(Quattro.Text) Or rrcd2.Fields("IdDateProroga").Value = CDate(Quattro.Text)) Then
                     Budget_2_2.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
                     Budget_2_2.Enabled = True
                     Budget_2_2.ReadOnly = False
                     Colonne_Renamed = 5
                 End If
 
-                If rrcd2.Fields("IdDateProroga").Value > CDate(Cinque.Text) Or rrcd2.Fields("IdDateProroga").Value = CDate(Cinque.Text) Then
+                If IsDate(Cinque.Text) AndAlso (rrcd2.Fields("IdDateProroga").Value > CDate(Cinque.Text) Or rrcd2.Fields("IdDateProroga").Value = CDate(Cinque.Text)) Then
                     Budget_1_3.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
                     Budget_1_3.Enabled = True
                     Budget_1_3.ReadOnly = False
                     Colonne_Renamed = 6
                 End If
 
-                If rrcd2.Fields("IdDateProroga").Value > CDate(Sei.Text) Or rrcd2.Fields("IdDateProroga").Value = CDate(Sei.Text) Then
+                If IsDate(Sei.Text) AndAlso (rrcd2.Fields("IdDateProroga").Value > CDate(Sei.Text) Or rrcd2.Fields("IdDateProroga").Value = CDate(Sei.Text)) Then
                     Budget_2_3.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
                     Budget_2_3.Enabled = True
                     Budget_2_3.ReadOnly = False
                     Colonne_Renamed = 7
                 End If
 
-                If rrcd2.Fields("IdDateProroga").Value > CDate(Sette.Text) Or rrcd2.Fields("IdDateProroga").Value = CDate(Sette.Text) Then
+                If IsDate(Sette.Text) AndAlso (rrcd2.Fields("IdDateProroga").Value > CDate(Sette.Text) Or rrcd2.Fields("IdDateProroga").Value = CDate(Sette.Text)) Then
                     Budget_1_4.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
                     Budget_1_4.Enabled = True
                     Budget_1_4.ReadOnly = False
                     Colonne_Renamed = 8
                 End If
 
-                If rrcd2.Fields("IdDateProroga").Value > CDate(Otto.Text) Or rrcd2.Fields("IdDateProroga").Value = CDate(Otto.Text) Then
+                If IsDate(Otto.Text) AndAlso (rrcd2.Fields("IdDateProroga").Value > CDate(Otto.Text) Or rrcd2.Fields("IdDateProroga").Value = CDate(Otto.Text)) Then
                     Budget_2_4.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
                     Budget_2_4.Enabled = True
                     Budget_2_4.ReadOnly = False
                     Colonne_Renamed = 9
                 End If
 
-                If rrcd2.Fields("IdDateProroga").Value > CDate(Nove.Text) Or rrcd2.Fields("IdDateProroga").Value = CDate(Nove.Text) Then
+                If IsDate(Nove.Text) AndAlso (rrcd2.Fields("IdDateProroga").Value > CDate(Nove.Text) Or rrcd2.Fields("IdDateProroga").Value = CDate(Nove.Text)) Then
                     Budget_1_5.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
                     Budget_1_5.Enabled = True
                     Budget_1_5.ReadOnly = False
                     Colonne_Renamed = 10
                 End If
 
-                If rrcd2.Fields("IdDateProroga").Value > CDate(Dieci.Text) Or rrcd2.Fields("IdDateProroga").Value = CDate(Dieci.Text) Then
+                If IsDate(Dieci.Text) AndAlso (rrcd2.Fields("IdDateProroga").Value > CDate(Dieci.Text) Or rrcd2.Fields("IdDateProroga").Value = CDate(Dieci.Text)) Then
                     Budget_2_5.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
                     Budget_2_5.Enabled = True
                     Budget_2_5.ReadOnly = False
@@ -498,61 +497,61 @@ L1:
 
             Else
 
-                If rrcd2.Fields("iddate").Value > CDate(Uno.Text) Or rrcd2.Fields("iddate").Value = CDate(Uno.Text) Then
+                If IsDate(Uno.Text) AndAlso (rrcd2.Fields("iddate").Value > CDate(Uno.Text) Or rrcd2.Fields("iddate").Value = CDate(Uno.Text)) Then
                     Budget_1_1.BackColor = System.Drawing.ColorTranslator.FromOle(&H99FFFF)
                     Budget_1_1.Enabled = True
                     Budget_1_1.ReadOnly = True
                 End If
 
-                If rrcd2.Fields("iddate").Value > CDate(Due.Text) Or rrcd2.Fields("iddate").Value = CDate(Due.Text) Then
+                If IsDate(Due.Text) AndAlso (rrcd2.Fields("iddate").Value > CDate(Due.Text) Or rrcd2.Fields("iddate").Value = CDate(Due.Text)) Then
                     Budget_2_1.BackColor = System.Drawing.ColorTranslator.FromOle(&H99FFFF)
                     Budget_2_1.Enabled = True
                     Budget_2_1.ReadOnly = True
                 End If
 
-                If rrcd2.Fields("iddate").Value > CDate(Tre.Text) Or rrcd2.Fields("iddate").Value = CDate(Tre.Text) Then
+                If IsDate(Tre.Text) AndAlso (rrcd2.Fields("iddate").Value > CDate(Tre.Text) Or rrcd2.Fields("iddate").Value = CDate(Tre.Text)) Then
                     Budget_1_2.BackColor = System.Drawing.ColorTranslator.FromOle(&H99FFFF)
                     Budget_1_2.Enabled = True
                     Budget_1_2.ReadOnly = True
                 End If
 
-                If rrcd2.Fields("iddate").Value > CDate(Quattro.Text) Or rrcd2.Fields("iddate").Value = CDate(Quattro.Text) Then
+                If IsDate(Quattro.Text) AndAlso (rrcd2.Fields("iddate").Value > CDate(Quattro.Text) Or rrcd2.Fields("iddate").Value = CDate(Quattro.Text)) Then
                     Budget_2_2.BackColor = System.Drawing.ColorTranslator.FromOle(&H99FFFF)
                     Budget_2_2.Enabled = True
                     Budget_2_2.ReadOnly = True
                 End If
 
-                If rrcd2.Fields("iddate").Value > CDate(Cinque.Text) Or rrcd2.Fields("iddate").Value = CDate(Cinque.Text) Then
+                If IsDate(Cinque.Text) AndAlso (rrcd2.Fields("iddate").Value > CDate(Cinque.Text) Or rrcd2.Fields("iddate").Value = CDate(Cinque.Text)) Then
                     Budget_1_3.BackColor = System.Drawing.ColorTranslator.FromOle(&H99FFFF)
                     Budget_1_3.Enabled = True
                     Budget_1_3.ReadOnly = True
                 End If
 
-                If rrcd2.Fields("iddate").Value > CDate(Sei.Text) Or rrcd2.Fields("iddate").Value = CDate(Sei.Text) Then
+                If IsDate(Sei.Text) AndAlso (rrcd2.Fields("iddate").Value > CDate(Sei.Text) Or rrcd2.Fields("iddate").Value = CDate(Sei.Text)) Then
                     Budget_2_3.BackColor = System.Drawing.ColorTranslator.FromOle(&H99FFFF)
                     Budget_2_3.Enabled = True
                     Budget_2_3.ReadOnly = True
                 End If
 
-                If rrcd2.Fields("iddate").Value > CDate(Sette.Text) Or rrcd2.Fields("iddate").Value = CDate(Sette.Text) Then
+                If IsDate(Sette.Text) AndAlso (rrcd2.Fields("iddate").Value > CDate(Sette.Text) Or rrcd2.Fields("iddate").Value = CDate(Sette.Text)) Then
                     Budget_1_4.BackColor = System.Drawing.ColorTranslator.FromOle(&H99FFFF)
                     Budget_1_4.Enabled = True
                     Budget_1_4.ReadOnly = True
                 End If
 
-                If rrcd2.Fields("iddate").Value > CDate(Otto.Text) Or rrcd2.Fields("iddate").Value = CDate(Otto.Text) Then
+                If IsDate(Otto.Text) AndAlso (rrcd2.Fields("iddate").Value > CDate(Otto.Text) Or rrcd2.Fields("iddate").Value = CDate(Otto.Text)) Then
                     Budget_2_4.BackColor = System.Drawing.ColorTranslator.FromOle(&H99FFFF)
                     Budget_2_4.Enabled = True
                     Budget_2_4.ReadOnly = True
                 End If
 
-                If rrcd2.Fields("iddate").Value > CDate(Nove.Text) Or rrcd2.Fields("iddate").Value = CDate(Nove.Text) Then
+                If IsDate(Nove.Text) AndAlso (rrcd2.Fields("iddate").Value > CDate(Nove.Text) Or rrcd2.Fields("iddate").Value = CDate(Nove.Text)) Then
                     Budget_1_5.BackColor = System.Drawing.ColorTranslator.FromOle(&H99FFFF)
                     Budget_1_5.Enabled = True
                     Budget_1_5.ReadOnly = True
                 End If
 
-                If rrcd2.Fields("iddate").Value > CDate(Dieci.Text) Or rrcd2.Fields("iddate").Value = CDate(Dieci.Text) Then
+                If IsDate(Dieci.Text) AndAlso (rrcd2.Fields("iddate").Value > CDate(Dieci.Text) Or rrcd2.Fields("iddate").Value = CDate(Dieci.Text)) Then
                     Budget_2_5.BackColor = System.Drawing.ColorTranslator.FromOle(&H99FFFF)
                     Budget_2_5.Enabled = True
                     Budget_2_5.ReadOnly = True
@@ -588,7 +587,7 @@ L1:
             ' before the extension and period 4 after it, LastPeriod is 3. If the project has no
             ' extension date, DataDiProroga is the earliest Date, so a dated first period ends the
             ' loop at once and LastPeriod keeps its previous value.
-            For i = 1 To 13
+            For i = 1 To 12
                 If DateArray(i) <= DataDiProroga Then
                     If DateArray(i) < DataDiProroga Or DateArray(i) = DataDiProroga Then
                         LastPeriod = i
@@ -603,7 +602,7 @@ L1:
         ' This replaces Resume Next. An error while closing is shown in a message box, then
         ' execution resumes at Exit Sub.
         On Error GoTo L2
-        rrcd2.Close()
+        If rrcd2.State <> ObjectStateEnum.adStateClosed Then rrcd2.Close()
         Exit Sub
 L2:
         MsgBox(Err.Description)
