@@ -31,6 +31,10 @@ Partial Friend Class Gestione_budget
 		Exit Sub
 ' Any failure to open, write or update the row is shown in a message box instead of being raised.
 L0: 	MsgBox(Err.Description)
+		If rs.State = ADODB.ObjectStateEnum.adStateOpen Then
+			If rs.EditMode <> ADODB.EditModeEnum.adEditNone Then rs.CancelUpdate()
+			rs.Close()
+		End If
 	End Sub
 	Private Sub SaveRecords()
 		On Error GoTo L1
@@ -219,6 +223,7 @@ L0:
 L1:
 		' Any error resumes at L0, so the recordsets are still closed, the bar hidden and the
 		' temporary table emptied.
+		MsgBox(Err.Description)
 		Resume L0
 	End Sub
 	Private Sub Visualizza_controlli()
@@ -268,7 +273,7 @@ L1:
 			' When a rate is given, the typed amount is saved as the expense and the budget is
 			' that amount divided by the rate, so 1500 at a rate of 1,5 saves 1000. Without a rate
 			' the typed amount becomes the budget.
-			If Not IsNothing.IsNt(RateOfExchange.Text + 0) Then
+			If Trim(RateOfExchange.Text) <> "" AndAlso Not IsNothing.IsNt(RateOfExchange.Text + 0) Then
 				Salvataggio("expenses_1_1", Budget_1_1.Text)
 				Salvataggio("budget_1_1", (Budget_1_1.Text + 0) / (RateOfExchange.Text + 0))
 			Else
