@@ -308,8 +308,8 @@ Partial Class Gestione_budget
 			Else
 				Salvataggio("budget_2_6", CDbl(Budget_2_6.Text) + 0)
 			End If
-			' Runs after both branches, so budget_2_6 ends up holding the text as typed.
-			Salvataggio("budget_2_6", Budget_2_6.Text)
+			' Reformatted after both branches, once the value has been saved.
+			Budget_2_6.Text = FormatNumber(Budget_2_6.Text, 2)
 
 			Calcola_totali()
 
@@ -368,17 +368,16 @@ Partial Class Gestione_budget
 			Exit Sub
 		End If
 
-		' The lookup runs only in the Else branch, that is when Id.Text converts to False.
-		If Id.Text Then
+		' The lookup runs only in the Else branch, that is when Id.Text is not empty.
+		If Id.Text = "" Then
 		Else
 			Bilancio.Visible = True
 			Label20.Visible = True
-			' Val keeps only the leading numeric part of Id.Text, so "12abc" queries idconto 12
-			' and empty text queries 0.
-			TblInput = "Select * from bilancioriassuntodettagliato where idconto = " & Val(Id.Text)
+			' Id.Text is the TmpRevision row id; the balance is the one of the row's account.
+			TblInput = "Select * from bilancioriassuntodettagliato where idconto = " & C_Conto
 			rrcd0.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-			' Only the first row's parzialeeuroConto is shown; with no rows Bilancio keeps its
-			' previous text.
+			' Only the first row's parzialeeuroConto is shown; with no rows it shows 0,00.
+			Bilancio.Text = "0,00"
 			If rrcd0.EOF = False Then
 				rrcd0.MoveFirst()
 				Bilancio.Text = rrcd0.Fields("parzialeeuroConto").Value
