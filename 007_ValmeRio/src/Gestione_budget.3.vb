@@ -293,7 +293,7 @@ Partial Friend Class Gestione_budget
 
         For i = 44 To 47
             DataGrid1.Columns(i).Width = 70
-            DataGrid1.Columns(i).Visible = True
+            DataGrid1.Columns(i).Visible = Not (V_vellalor = True)
             DataGrid1.Columns(i).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
             DataGrid1.Columns(i).DefaultCellStyle.Format = "#,##0.00"
 
