@@ -16,15 +16,15 @@ Partial Friend Class Gestione_budget
 
         On Error Resume Next
 
-        If IsNt(DataGrid1.Rows.Count) Then Exit Sub
+        If DataGrid1.Rows.Count = 0 OrElse DataGrid1.CurrentRow Is Nothing Then Exit Sub
 
 
         ' Reset before the lookup so an account with no contiforfait row, or a null quota, shows
         ' zero instead of the previous account's share.
         QuotaForfait.Text = "0,00"
 
-        ' Under On Error Resume Next, a missing current row makes each of these lines fail
-        ' silently, so the boxes keep the values of the previously shown account.
+        ' The check above leaves before these lines when the grid has no current row, so the
+        ' boxes never show the values of the previously shown account.
         C_Conto = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells.Item("idconto").Value
 
         rrcd0.Open("select * from contiforfait where idconto = " & C_Conto, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
@@ -63,9 +63,9 @@ Partial Friend Class Gestione_budget
 
         End If
 
-        ' Only BudgetApproved is tested for null here, but the chosen revision decides which
-        ' column is actually read.
-        If IsNt(DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells.Item("BudgetApproved").Value) = False Then
+        ' The column chosen by the revision is the one tested for null here, since it is the
+        ' column actually read.
+        If IsNt(DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells.Item(If(revisione.Text = 0, "BudgetApproved", "BudgetRevised" & revisione.Text)).Value) = False Then
 
 
             ' With Option Strict Off the text of revisione is compared as a number. 0 selects
