@@ -116,6 +116,7 @@ Partial Friend Class Gestione_budget
                     ' calculation here leaves 0 rather than the previous share. Example: 200000 *
                     ' 12,5 / 100 = 25000,00.
                     rrcd2.Fields("ContributoONG").Value = Math.Round((rrcd2.Fields("ammontareTotale").Value * rrcd2.Fields("PercOng").Value) / 100, 2)
+                    On Error GoTo Err_Carica_Progetto
                     rrcd2.Update()
                 End If
                 rrcd2.Close()
@@ -124,7 +125,7 @@ Partial Friend Class Gestione_budget
                 ' BudgetRiepilogo keeps one row per project, created on first use and overwritten
                 ' afterwards.
                 If rrcd2.EOF Then rrcd2.AddNew()
-                rrcd2.Fields("idprogetto").Value = rrcd0.Fields("id").Value
+                rrcd2.Fields("idprogetto").Value = Id_Progetto
                 rrcd2.Fields("BudgetValuta").Value = BudgetValuta
                 rrcd2.Fields("BudgetEuro").Value = BudgetEuro
                 If Not IsNt(BudgetEuro) Then
@@ -198,7 +199,7 @@ Err_Carica_Progetto:
         sql = sql & vbCrLf & " And id = " & Id_Progetto
 
         cn.Execute(sql)
-        sql = sql & vbCrLf & "Update progettitermine Set TassoBudget = 1"
+        sql = "Update progettitermine Set TassoBudget = 1"
         sql = sql & vbCrLf & "WHERE(SELECT idvalutaReport FROM Progetti Where  Progetti.Id=progettitermine.Id) = 1001"
         cn.Execute(sql)
         ' Nulls are zeroed first because FirstBudget + Revisions would otherwise give NULL for the
@@ -243,6 +244,7 @@ Err_Carica_Progetto:
         ' The flat-rate share is reset before the selected account is shown and totals are
         ' recomputed.
         QuotaForfait.Text = "0,00"
+        If DataGrid1.CurrentRow Is Nothing Then Exit Sub
         If Not IsNt(DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("idconto").Value) Then
 
             Call Visualizza()
