@@ -15,6 +15,7 @@ Partial Friend Class Gestione_budget
 				
 				ImportoConVirgola = QuotaForfait.Text
 				ControllaVirgola(ImportoConVirgola)
+				If Not IsNumeric(ImportoConVirgola) Then QuotaForfait.Text = "0,00" : Exit Sub
 				
 				QuotaForfait.Text = FormatNumber(ImportoConVirgola, 2)
 				
@@ -244,8 +245,9 @@ Partial Friend Class Gestione_budget
                     sql = "select * from progettitermine  "
                     sql = sql & vbCrLf & "  where id = " & C_Progetto
 
-                    ' From here any runtime error jumps to ErrHand and ends the sub silently, so
-                    ' rows already updated in the loop keep their new values.
+                    ' From here any runtime error jumps to ErrHand, which shows the error, closes
+                    ' the recordset and recomputes the totals; rows already updated in the loop
+                    ' keep their new values.
                     On Error GoTo ErrHand
                     rrcd1.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
                     ' Defaults are set only when the project has no row yet; an existing row keeps
@@ -307,5 +309,11 @@ Partial Friend Class Gestione_budget
         End If
         Exit Sub
 ErrHand:
+        MsgBox(Err.Description)
+        If rrcd1.State <> ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        Calcola_totali()
     End Sub
 End Class
