@@ -192,7 +192,7 @@ Partial Friend Class Gestione_budget
             ' Only a nonzero-looking rate per IsNt splits the save: the typed amount goes to
             ' expenses_2_5 and the converted one to budget_2_5; otherwise the amount goes straight
             ' to budget_2_5.
-            If Not IsNt(CDbl(RateOfExchange.Text) + 0) Then
+            If IsNumeric(RateOfExchange.Text) AndAlso Not IsNt(CDbl(RateOfExchange.Text) + 0) Then
                 k = "expenses_2_5"
                 w = CDbl(Budget_2_5.Text) + 0
                 Salvataggio(k, w)
