@@ -222,6 +222,7 @@ CHIEDI:
             DataGrid1.Columns(I).ReadOnly = 0
             DataGrid1.Columns(I).DefaultCellStyle.BackColor = Color.LightGreen
         Next
+        DataGrid1.Columns(DataGrid1.Columns.Count - 3).ReadOnly = True
         DataGrid1.Columns(7).DefaultCellStyle.BackColor = Color.LightYellow
         DataGrid1.Columns(DataGrid1.Columns.Count - 3 ).DefaultCellStyle.BackColor = Color.GreenYellow
         For I = 5 To 6
@@ -485,9 +486,9 @@ CHIEDI:
 
             sql = sql & vbCrLf & ", (Select Sum(DareRendiconto-AvereRendiconto)"
             sql = sql & vbCrLf & "          FROM Partitadoppia PA"
-            ' Covers lines with NrRes of 1 or less. Lines with a NULL NrRes fail this test and are
+            ' Covers lines with NrRes below 1. Lines with a NULL NrRes fail this test and are
             ' excluded.
-            sql = sql & vbCrLf & "          Where NOT NrRes > 1"
+            sql = sql & vbCrLf & "          Where NOT NrRes >= 1"
             sql = sql & vbCrLf & "          AND (IdConto = ContiRes.idConto)"
             sql = sql & vbCrLf & " and (NOT EXISTS"
             sql = sql & vbCrLf & " (SELECT  IdConto FROM Partitadoppia AS B "
@@ -723,6 +724,7 @@ CHIEDI:
         ' Non-numeric text is ignored without saving or reloading.
         If Not IsNumeric(NrRes.Text) Then Exit Sub
         i1 = NrRes.Text
+        If i1 > 20 Then Exit Sub
         If Not IsNt(i1) Then
 
             sql = "SELECT idConto1 from progetti where id=" & Id_Progetto
