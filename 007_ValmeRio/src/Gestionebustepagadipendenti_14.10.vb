@@ -4,12 +4,12 @@ Partial Friend Class Gestionebustepagadipendenti_14
     ''' <summary>
     ''' Posts each income-tax line of the slip as one accounting transaction. It relies on
     ''' Visualizza having loaded the offices, project, contact, transaction number and local office
-    ''' first. After the next line, any failing statement is skipped and execution continues with
-    ''' the next one.
+    ''' first. If any statement fails, the error is shown, the pending line is cancelled and the
+    ''' recordset is closed.
     ''' </summary>
     Private Sub ContabilizzaIrpef()
         Dim kk As New ADODB.Recordset
-        On Error Resume Next
+        On Error GoTo ErrContabilizza
 
       
         ' Only lines with an account and a nonzero Dare+Avere sum are posted, in entry order.
@@ -107,6 +107,14 @@ Partial Friend Class Gestionebustepagadipendenti_14
             Cn_rcd1Update(rrcd4)
             kk.MoveNext()
         Loop
+        kk.Close()
+        kk = Nothing
+        Exit Sub
+
+ErrContabilizza:
+        MsgBox(Err.Description)
+        If rrcd4.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
+        If kk.State = ADODB.ObjectStateEnum.adStateOpen Then kk.Close()
         kk = Nothing
 
     End Sub
@@ -164,10 +172,10 @@ Partial Friend Class Gestionebustepagadipendenti_14
         Me.AltreTrattenute.Text = FormatNumber(rst.Fields("AltreTrattenute").Value, 2)
         Me.Acconti.Text = FormatNumber(rst.Fields("Acconti").Value, 2)
         Me.InpsTotale.Text = FormatNumber(rst.Fields("InpsDatore").Value + rst.Fields("inpsdipendente").Value, 2)
-        ' INAIL totals are shown with 1 decimal and INPS totals with 2.
-        Me.InailTotale.Text = FormatNumber(rst.Fields("InailDatore").Value + rst.Fields("InailDipendente").Value, 1)
+        ' INAIL and INPS totals are shown with 2 decimals.
+        Me.InailTotale.Text = FormatNumber(rst.Fields("InailDatore").Value + rst.Fields("InailDipendente").Value, 2)
         Me.TotaleInps.Text = FormatNumber(rst.Fields("InpsDatore").Value + rst.Fields("inpsdipendente").Value, 2)
-        Me.TotaleInail.Text = FormatNumber(rst.Fields("InailDatore").Value + rst.Fields("InailDipendente").Value, 1)
+        Me.TotaleInail.Text = FormatNumber(rst.Fields("InailDatore").Value + rst.Fields("InailDipendente").Value, 2)
 
 
         ImponibileInps.Text = FormatNumber(0, 2)
@@ -191,9 +199,8 @@ Partial Friend Class Gestionebustepagadipendenti_14
         QuotaInail.Text = "0,00"
         QuotaInps.Text = "0,00"
 
-        ' The share is taken from the displayed totals, so the INAIL one uses the 1-decimal
-        ' rounded total. Example: 3.27 employee and 10.00 employer give a total shown as 13.3 and
-        ' a share of 0.2459.
+        ' The share is taken from the displayed totals. Example: 3.27 employee and 10.00
+        ' employer give a total shown as 13.27 and a share of 0.2464.
         If IsNt(CDbl(Me.InailTotale.Text)) = False Then QuotaInail.Text = FormatNumber(CDbl(Me.InailDipendente.Text) / CDbl(Me.InailTotale.Text), 4)
         If IsNt(Me.InpsTotale.Text) = False Then QuotaInps.Text = FormatNumber(CDbl(Me.InpsDipendente.Text) / CDbl(Me.InpsTotale.Text), 4)
 
