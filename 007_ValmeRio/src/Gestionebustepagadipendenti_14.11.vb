@@ -5,7 +5,11 @@ Partial Friend Class Gestionebustepagadipendenti_14
         On Error Resume Next
         ' Under On Error Resume Next a missing column or no current row skips the failing
         ' statement. The remaining fields still load.
-        Id_busta_dettaglio = DataGrid1.CurrentRow.Cells("id").Value
+        If Tabella_Buste <> "bustedettaglio" Then
+            Id_busta_dettaglio = DataGrid1.CurrentRow.Cells("IdAutonumber").Value
+        Else
+            Id_busta_dettaglio = DataGrid1.CurrentRow.Cells("id").Value
+        End If
         CaricaConti()
 
         Dim sVistorip As String = ""
@@ -153,9 +157,9 @@ Partial Friend Class Gestionebustepagadipendenti_14
             DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
 
             If Not IsNt(C_ProgettoRendiconto) Then
-                ' Here the slip date is passed as both dates. The KeyPress path passes the
-                ' report date as the second one.
-                If ControllaDate(CDate(Databusta.Text), CDate(Databusta.Text), C_ProgettoRendiconto, Id_SedeGlobale) = False Then
+                ' Here, as in the KeyPress path, the report date is passed as the second
+                ' one.
+                If ControllaDate(CDate(Databusta.Text), CDate(DataReport.Text), C_ProgettoRendiconto, Id_SedeGlobale) = False Then
                     MsgBox(S_WrongDate(), MsgBoxStyle.Critical)
                     DcProgetto.Text = "Seleziona"
                     Databusta.Focus()
@@ -168,7 +172,7 @@ Partial Friend Class Gestionebustepagadipendenti_14
                 End If
             End If
 
-            If DataValiditaProgetto(CDate(DataReport.Text), C_ProgettoRendiconto) = False Then
+            If IsNt(C_ProgettoRendiconto) AndAlso DataValiditaProgetto(CDate(DataReport.Text), C_ProgettoRendiconto) = False Then
                 MsgBox(S_NonElDate(), MsgBoxStyle.Critical)
 
             End If
