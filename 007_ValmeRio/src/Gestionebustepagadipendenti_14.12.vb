@@ -158,11 +158,6 @@ Partial Friend Class Gestionebustepagadipendenti_14
 			
 		End If
 		
-		' Runs whether or not the block above ran; if it did not, InailDolVar is still 0, so the
-		' total shows 0,00 and the employer part becomes minus the employee part.
-		InailTotale.Text = FormatNumber(InailDolVar, 2)
-		InailDatore.Text = FormatNumber(CDbl(InailTotale.Text) - CDbl(InailDipendente.Text), 2)
-		
 		If IsNothing.IsNt(InailTotale.Text) Then InailTotale.Text = FormatNumber(0, 2)
 		
 	End Sub
@@ -280,11 +275,6 @@ Partial Friend Class Gestionebustepagadipendenti_14
 		End If
 		
 		If IsNothing.IsNt(InpsTotale.Text) Then InpsTotale.Text = FormatNumber(0, 2)
-		
-		' Runs whether or not the block above ran; if it did not, InpsTotaleVar is still 0, so the
-		' total shows 0,00 and the employer part becomes minus the employee part.
-		InpsTotale.Text = FormatNumber(InpsTotaleVar, 2)
-		InpsDatore.Text = FormatNumber(CDbl(InpsTotale.Text) - CDbl(InpsDipendente.Text), 2)
 
 		If IsNothing.IsNt(InpsTotale.Text) Then InpsTotale.Text = FormatNumber(0, 2)
 		
