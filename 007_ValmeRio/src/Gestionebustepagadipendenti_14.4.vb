@@ -52,7 +52,7 @@ Partial Class Gestionebustepagadipendenti_14
 
         Errore_Dati = False
 
-        If ControllaDate(CDate(Databusta.Text), CDate(DataReport.Text), C_ProgettoRendiconto, Id_SedeGlobale) = False Then MsgBox(S_WrongDate, MsgBoxStyle.Critical) : Databusta.Focus() : Exit Sub
+        If ControllaDate(CDate(Databusta.Text), CDate(DataReport.Text), C_ProgettoRendiconto, Id_SedeGlobale) = False Then Me.Cursor = Cursors.Default : MsgBox(S_WrongDate, MsgBoxStyle.Critical) : Databusta.Focus() : Exit Sub
         If DataValiditaProgetto(CDate(DataReport.Text), C_ProgettoRendiconto) = False Then MsgBox(S_NonElDate, MsgBoxStyle.Critical)
 
         If Not IsNt(Emolumentolordo.Text) And Not IsNt(Id_busta_dettaglio) Then
@@ -133,6 +133,7 @@ Partial Class Gestionebustepagadipendenti_14
         PosDgv1 = 0
         PosDgv1 = DataGrid1.CurrentRow.Index
         cn.Execute("delete from bustedettaglio where id=" & DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("id").Value)
+        If Err.Number <> 0 Then Exit Sub
         On Error Resume Next
         Ridimensiona_dettaglio()
         Azzera_dettaglio()
@@ -334,7 +335,7 @@ Partial Class Gestionebustepagadipendenti_14
             End If
             DataReport.Text = testoData
 
-            If ControllaDate(CDate(Databusta.Text), CDate(Databusta.Text), C_ProgettoRendiconto, 0) = False Then MsgBox(S_WrongDate, MsgBoxStyle.Critical) : Databusta.Focus() : Exit Sub
+            If ControllaDate(CDate(Databusta.Text), CDate(DataReport.Text), C_ProgettoRendiconto, 0) = False Then MsgBox(S_WrongDate, MsgBoxStyle.Critical) : Databusta.Focus() : Exit Sub
             If DataValiditaProgetto(CDate(DataReport.Text), C_ProgettoRendiconto) = False Then MsgBox(S_NonElDate, MsgBoxStyle.Critical)
 
 
