@@ -144,7 +144,7 @@ Partial Class Gestionebustepagadipendenti_14
 			ParnTrovati = rrcd0.RecordCount	'Serve Per Verificare Quanti Record Ci Sono
 		End If
 
-		Do Until ParnTrovati = 8
+		Do Until ParnTrovati >= 8
 			ParnTrovati = ParnTrovati + 1
 
 
@@ -180,6 +180,7 @@ Partial Class Gestionebustepagadipendenti_14
 				.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 				If .EOF Then
 					.AddNew()
+					.Fields("idbusta").Value = Id_Busta
 				End If
 				.Fields("idconto").Value = rrcd0.Fields("idconto").Value
 				.Fields("ImportoAvere").Value = rrcd0.Fields("ImportoAvere").Value
