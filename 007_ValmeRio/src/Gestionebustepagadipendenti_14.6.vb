@@ -12,10 +12,10 @@ Partial Class Gestionebustepagadipendenti_14
     ''' the final delete then removes.
     ''' </summary>
     Private Sub SalvataggioIrpefTemp(ByRef i As Short)
-        ' Every failure up to the ledger Update is passed over and execution goes on with the next
+        ' Every failure shows its message through errorgest and execution goes on with the next
         ' statement. A text that does not convert to a number, or a failed Open, does not stop the
         ' method, and the later steps still run.
-        On Error Resume Next
+        On Error GoTo errorgest
         Select Case i
             Case 0
                 ' When IsNt holds for the slot's text, the slot's ledger line is removed and its
@@ -226,7 +226,7 @@ Partial Class Gestionebustepagadipendenti_14
                                 .Fields("ImportoAvere").Value = 0
                         End Select
                         '** fare anche la tabella ricalcolata
-                        On Error Resume Next
+                        On Error GoTo errorgest
                         If rrcd0.EOF Then
                             rrcd0.AddNew()
                             rrcd0.Fields("IdBusta").Value = Id_Busta
@@ -257,7 +257,7 @@ Partial Class Gestionebustepagadipendenti_14
                                 .Fields("ImportoAvere").Value = 0
                         End Select
                         '** fare anche la tabella ricalcolata
-                        On Error Resume Next
+                        On Error GoTo errorgest
                         If rrcd0.EOF Then
                             rrcd0.AddNew()
                             rrcd0.Fields("IdBusta").Value = Id_Busta
@@ -286,7 +286,7 @@ Partial Class Gestionebustepagadipendenti_14
                                 .Fields("ImportoAvere").Value = 0
                         End Select
                         '** fare anche la tabella ricalcolata
-                        On Error Resume Next
+                        On Error GoTo errorgest
                         If rrcd0.EOF Then
                             rrcd0.AddNew()
                             rrcd0.Fields("IdBusta").Value = Id_Busta
@@ -315,7 +315,7 @@ Partial Class Gestionebustepagadipendenti_14
                                 .Fields("ImportoAvere").Value = 0
                         End Select
                         '** fare anche la tabella ricalcolata
-                        On Error Resume Next
+                        On Error GoTo errorgest
                         If rrcd0.EOF Then
                             rrcd0.AddNew()
                             rrcd0.Fields("IdBusta").Value = Id_Busta
@@ -344,7 +344,7 @@ Partial Class Gestionebustepagadipendenti_14
                                 .Fields("ImportoAvere").Value = 0
                         End Select
                         '** fare anche la tabella ricalcolata
-                        On Error Resume Next
+                        On Error GoTo errorgest
                         If rrcd0.EOF Then
                             rrcd0.AddNew()
                             rrcd0.Fields("IdBusta").Value = Id_Busta
@@ -373,7 +373,7 @@ Partial Class Gestionebustepagadipendenti_14
                                 .Fields("ImportoAvere").Value = 0
                         End Select
                         '** fare anche la tabella ricalcolata
-                        On Error Resume Next
+                        On Error GoTo errorgest
                         If rrcd0.EOF Then
                             rrcd0.AddNew()
                             rrcd0.Fields("IdBusta").Value = Id_Busta
@@ -402,7 +402,7 @@ Partial Class Gestionebustepagadipendenti_14
                                 .Fields("ImportoAvere").Value = 0
                         End Select
                         '** fare anche la tabella ricalcolata
-                        On Error Resume Next
+                        On Error GoTo errorgest
                         If rrcd0.EOF Then
                             rrcd0.AddNew()
                             rrcd0.Fields("IdBusta").Value = Id_Busta
@@ -431,7 +431,7 @@ Partial Class Gestionebustepagadipendenti_14
                                 .Fields("ImportoAvere").Value = 0
                         End Select
                         '** fare anche la tabella ricalcolata
-                        On Error Resume Next
+                        On Error GoTo errorgest
                         If rrcd0.EOF Then
                             rrcd0.AddNew()
                             rrcd0.Fields("IdBusta").Value = Id_Busta
@@ -451,9 +451,9 @@ Partial Class Gestionebustepagadipendenti_14
                         rrcd0.Close()
                 End Select
                 .Update()
-                ' From here on, errors show their message and resume at the next statement, so
-                ' Close and the final delete still run. Errors raised before this point are never
-                ' shown.
+                EseguiSqlComm("update BustePagaIrpef" & NomePc & " set IdBusta = " & .Fields("idautonumber").Value & " where idautonumber = " & i + 1)
+                ' Errors show their message and resume at the next statement, so Close and the
+                ' final delete still run.
                 On Error GoTo errorgest
                 .Close()
             End With
