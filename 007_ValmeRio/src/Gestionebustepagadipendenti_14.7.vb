@@ -5,7 +5,7 @@ Partial Friend Class Gestionebustepagadipendenti_14
     Private Sub Salvataggio_dettaglio()
 
 
-        On Error Resume Next
+        On Error GoTo errore
         ' A detail line without an amount is not saved.
         If IsNt(Eurodepositi.Text) Then Exit Sub
         ' A set detail id edits that row; otherwise a new row is appended.
@@ -19,7 +19,10 @@ Partial Friend Class Gestionebustepagadipendenti_14
                 rrcd1.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
                 rrcd1.AddNew()
         End If
-        If IsNt(Id_Busta) Then MsgBox(S_WrongExp())
+        If IsNt(Id_Busta) Then
+            MsgBox(S_WrongExp())
+            GoTo errore
+        End If
 
             rrcd1!IdBusta = Id_Busta
             rrcd1!idconto = Cd_conto
@@ -50,8 +53,10 @@ Partial Friend Class Gestionebustepagadipendenti_14
 errore:
 
         Errore = True
+        If rrcd1.State = ObjectStateEnum.adStateOpen Then
             rrcd1.CancelUpdate()
             rrcd1.Close()
+        End If
 
     End Sub
     Private Sub Azzera_dettaglio()
@@ -205,6 +210,7 @@ errore:
         If Not IsNumeric(ArrPrecedente.Text) Then ArrPrecedente.Text = "0,00"
         If Not IsNumeric(AltriFondiDipendente.Text) Then AltriFondiDipendente.Text = "0,00"
         If Not IsNumeric(AltriFondiDatore.Text) Then AltriFondiDatore.Text = "0,00"
+        If Not IsNumeric(AltreTrattenute.Text) Then AltreTrattenute.Text = "0,00"
 
         ' The tax total must start at zero, because it is rebuilt on every call. Otherwise it
         ' would add onto the previous total.
