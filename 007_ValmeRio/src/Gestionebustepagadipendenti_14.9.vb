@@ -705,9 +705,9 @@ L15:
             While rrcd0.EOF = False
 
                 ' A row whose eurodepositi is not numeric, or is empty by IsNothing.IsNt, adds no
-                ' cost row. The contribution rows below still run for it, with Percentuale as it
-                ' stands.
+                ' cost row and no contribution rows.
                 If IsNumeric(rrcd0.Fields("eurodepositi").Value) = False Or IsNothing.IsNt(rrcd0.Fields("eurodepositi").Value) = True Then
+                    GoTo L2
                 Else
 
                     If IsNothing.IsNt(rrcd0.Fields("eurodepositi").Value) Then
@@ -790,10 +790,11 @@ L15:
                     Cn_rcd1Update(rrcd4)
 
                     ' RipartitoEmolumento grows before the INAIL, INPS and other-fund rows of the
-                    ' same detail row are written. So on the row that brings the total to exactly
-                    ' 100, those rows already take the remainder. Shares that sum to 99.99 or
-                    ' 100.01 never trigger the remainder.
+                    ' same detail row are written. So on the row that brings the total to 100,
+                    ' taken to two decimals, those rows already take the remainder. Shares that
+                    ' sum to 99.99 or 100.01 never trigger the remainder.
                     RipartitoEmolumento = RipartitoEmolumento + Percentuale
+                    If Math.Round(RipartitoEmolumento, 2) = 100 Then RipartitoEmolumento = 100
 
                 End If
 
@@ -1243,6 +1244,7 @@ L2:
 
 ' Both the normal path and the Def handler arrive here.
 L3:
+        On Error Resume Next
 
         Close_rrcd()
 
