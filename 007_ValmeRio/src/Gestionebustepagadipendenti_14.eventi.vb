@@ -22,9 +22,9 @@ Partial Friend Class Gestionebustepagadipendenti_14
 	End Sub
 
 	Private Sub ImponibileInps_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ImponibileInps.Enter
-		' An empty INPS base starts from the gross pay, shown with two decimals; the whole text is
-		' then selected so typing overwrites it.
-		If IsNothing.IsNt(ImponibileInps.Text) Then ImponibileInps.Text = FormatNumber(Emolumentolordo.Text, 2)
+		' An empty INPS base starts from the gross pay when that is numeric, shown with two
+		' decimals; the whole text is then selected so typing overwrites it.
+		If IsNothing.IsNt(ImponibileInps.Text) AndAlso IsNumeric(Emolumentolordo.Text) Then ImponibileInps.Text = FormatNumber(Emolumentolordo.Text, 2)
 		With ImponibileInps
 			.Select(0, Len(.Text))
 		End With
