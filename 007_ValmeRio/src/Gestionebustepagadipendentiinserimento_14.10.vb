@@ -59,7 +59,7 @@ Partial Class Gestionebustepagadipendentiinserimento_14
 
             collaboratore = CStr(rrcd0.Fields("nomesocietà").Value)
             C_SedeCompetenza = rrcd0.Fields("idsede").Value
-            TipoAnagrafica = CDbl(rrcd10.Fields("idtipoanagrafica").Value)
+            TipoAnagrafica = CDbl(rrcd0.Fields("idtipoanagrafica").Value)
             rrcd0.Close()
             Dim conto1 As Double
             Dim arrot As Decimal
