@@ -95,6 +95,8 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
                         cmdContatto.Parameters.Append(cmdContatto.CreateParameter("idcontatto", ADODB.DataTypeEnum.adDouble, ADODB.ParameterDirectionEnum.adParamInput, , C_Contatto))
                         ' rrcd0 is not local to this handler. It is closed right after reading
                         ' because ADO raises an error when an open recordset is opened again.
+                        If rrcd0.State = ADODB.ObjectStateEnum.adStateOpen Then rrcd0.Close()
+                        C_SedeCompetenza = Id_SedeGlobale
                         rrcd0.Open(cmdContatto, , ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic, -1)
                         ' A contact with no branch falls back to the global branch, so the branch
                         ' combo is never left without an id.
