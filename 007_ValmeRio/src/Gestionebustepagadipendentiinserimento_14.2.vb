@@ -156,6 +156,14 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
     Private Sub SalvataggioIrpefTemp(ByRef i As Short)
         On Error Resume Next
 
+        ' A slot whose amount box holds text that is not a number is not saved; the row keeps
+        ' its previous values and the box gets the focus.
+        Dim BoxImporto As System.Windows.Forms.TextBox = CType(Choose(i + 1, ImpIrpef0, ImpIrpef1, ImpIrpef2, ImpIrpef3, ImpIrpef4, ImpIrpef5, ImpIrpef6, ImpIrpef7), System.Windows.Forms.TextBox)
+        If BoxImporto IsNot Nothing AndAlso Not IsNothing.IsNt(BoxImporto.Text) AndAlso Not IsNumeric(BoxImporto.Text) Then
+            BoxImporto.Focus()
+            Exit Sub
+        End If
+
         ' Slot i is stored in row i + 1. The row is added only if it is missing, so each slot
         ' keeps a single row.
         sql = "select * from BustePagaIrpef" & NomePc & " where idautonumber = " & i + 1
