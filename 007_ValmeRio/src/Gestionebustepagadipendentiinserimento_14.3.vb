@@ -27,6 +27,9 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
 				AlInail.Text = 1
 			End If
 
+			If Not IsNumeric(AlInail.Text) Then
+				AlInail.Text = FormatNumber(0, 3)
+			End If
 			ImportoConVirgola = AlInail.Text
 			ControllaVirgola(ImportoConVirgola)
 
@@ -442,6 +445,7 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
 		Else
 			If IsNothing.IsNt(C_SedeCompetenza) Then
 				ComboSede.Focus()
+				Exit Sub
 			End If
 		End If
 
