@@ -20,13 +20,17 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
 			'************************************************
 			ArrContoIrpef0 = LeggiTabellaBustePaga.FF_Irpef(C_Contatto)
 			' The regional and municipal accounts are assigned only when they differ from the main
-			' IRPEF account. Otherwise ArrContoIrpef1 or 2 keeps the value it held before this
+			' IRPEF account. Otherwise ArrContoIrpef1 or 2 is cleared for this
 			' selection.
 			If LeggiTabellaBustePaga.FF_Irpef(C_Contatto) <> LeggiTabellaBustePaga.FF_IrpefReg(C_Contatto) Then
 				ArrContoIrpef1 = LeggiTabellaBustePaga.FF_IrpefReg(C_Contatto)
+			Else
+				ArrContoIrpef1 = Nothing
 			End If
 			If LeggiTabellaBustePaga.FF_Irpef(C_Contatto) <> LeggiTabellaBustePaga.FF_IrpefCom(C_Contatto) Then
 				ArrContoIrpef2 = LeggiTabellaBustePaga.FF_IrpefCom(C_Contatto)
+			Else
+				ArrContoIrpef2 = Nothing
 			End If
 			' The display text is nomeconto and contoreport joined by a space, looked up by
 			' idconto.
@@ -266,10 +270,11 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
 					.Select(0, Len(.Text))
 				End With
 				DataReport.Focus()
+				Exit Sub
 			Else
 				DataReport.Text = DataDigitata
 			End If
-			' These run whether or not the date was accepted, so focus always ends on DcProgetto.
+			' These run only once the date has been accepted, so focus then ends on DcProgetto.
 			Frame1.Visible = True
 			Frame2.Visible = True
 			Frame3.Visible = True
