@@ -358,7 +358,7 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
     ''' otherwise appends a new line.
     ''' </summary>
     Private Sub Salvataggio_dettaglio()
-        On Error Resume Next
+        On Error GoTo ErroreSalvataggio
         If IsNt(Id_busta_dettaglio) = False Then
             sql = "Select * from " & Tabella_Buste & " where idautonumber=" & Id_busta_dettaglio
             rrcd1.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
@@ -387,11 +387,20 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
         rrcd1.Close()
 
         On Error Resume Next
-        ' Clearing the id makes the next save append a new line. Under Resume Next this reset and
-        ' the refresh happen even if Update failed.
+        ' Clearing the id makes the next save append a new line. This reset and the refresh run
+        ' only after a successful Update.
         Id_busta_dettaglio = 0
         Ridimensiona_dettaglio()
         St_TotaleEmolumento()
+        Exit Sub
+
+ErroreSalvataggio:
+        Dim Messaggio As String = Err.Description
+        If rrcd1.State = ObjectStateEnum.adStateOpen Then
+            If rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        MsgBox(Messaggio, MsgBoxStyle.Exclamation)
     End Sub
 
 End Class
