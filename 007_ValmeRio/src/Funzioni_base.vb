@@ -21,7 +21,7 @@ Module Funzioni_base
         ' Errors are ignored, so a missing table also returns False. True requires at least one
         ' row in AbilitazioneAccessi.
         rrcd0.Open("AbilitazioneAccessi", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-        If rrcd0.EOF = False Then
+        If Err.Number = 0 AndAlso rrcd0.EOF = False Then
             F_abilitazioneUtenti = True
         End If
         rrcd0.Close()
@@ -117,6 +117,7 @@ Module Funzioni_base
             Case Is < 0
                 'Taglio la stringa a destra
                 FormatIntZero = Left(CStr(A), Len)
+                Exit Function
         End Select
 
         ' One copy of Car is added per missing position, so a Car longer than one character makes
@@ -155,6 +156,7 @@ Module Funzioni_base
             Case Is < 0
                 'Taglio la stringa a destra
                 FormatStrLZero = Left(A, Len)
+                Exit Function
         End Select
 
         For i = 0 To Len - TempLen - 1
