@@ -331,7 +331,7 @@ Partial Module Funzioni_leggi_conto_fornitori
                 Ssql = Ssql & " donazioniricevute"
                 Ssql = Ssql & " where idautonumber = ?"
                 Rs.Open(ComandoId(Ssql, C_Donazione), , 1, 2)
-                If Not IsNt(Rs.Fields("DataDonazione").Value) Then
+                If Not Rs.EOF AndAlso Not IsNt(Rs.Fields("DataDonazione").Value) Then
                     F_DataUltima = Rs.Fields("DataDonazione").Value
                 End If
             End If
