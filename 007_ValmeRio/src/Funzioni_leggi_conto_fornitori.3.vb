@@ -272,7 +272,7 @@ wexit:
 
 
                 If Not IsNt(.Fields("Donazione").Value) Then
-                    If Not IsNt(mesi) Then
+                    If mesi <> 0 Then
                         F_Invii = F_Invii + (.Fields("Donazione").Value / mesi) * mesi1
                     End If
 
@@ -472,7 +472,7 @@ wexit:
 
         With rs
             .Open("select * from TabellaUilityConti where id = 7", cn, 3, 3)
-            If Not .EOF Then
+            If .State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not .EOF Then
                 .MoveFirst()
                 If Not IsNt(.Fields("Lunghezza").Value) Then
                     F_SoloLoco = True
