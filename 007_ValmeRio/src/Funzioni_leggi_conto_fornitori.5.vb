@@ -115,8 +115,8 @@ Partial Module Funzioni_leggi_conto_fornitori
 
         On Error GoTo err_DataMinimaProgetto
 
-        ' Transaction and report minima come from two separate queries. The report date wins only
-        ' when it is earlier than the transaction minimum already found.
+        ' Transaction and report minima come from two separate queries. The report date wins when
+        ' no transaction minimum was found or when it is earlier than that minimum.
         Dim Sql As String = "Select min(datatransazione) as DataRegistrazione from partitadoppia " _
                             & "where idprogettorendiconto = " & Id_Progetto
         Rs.Open(Sql, ModuliUniversali.cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic, -1)
@@ -410,7 +410,7 @@ errore_F_codSia:
                 ' starts with "C.IV" (Like with the * wildcard). So "C.IV.1" qualifies, but
                 ' "C.III" does not, nor does a C.IV code under another mastro.
                 If rs.Fields("Idmastro").Value = 3 And rs.Fields("IdGruppi").Value Like "C.IV*" Then
-                    F_Finanziario = True
+                    If Err.Number = 0 Then F_Finanziario = True
                 End If
             End If
         End If
