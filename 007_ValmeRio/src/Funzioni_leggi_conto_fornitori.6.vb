@@ -39,7 +39,7 @@ Partial Module Funzioni_leggi_conto_fornitori
         If rs1.EOF Then
         Else
             ' Like is a pattern match, so "C.IV", "C.IV.1" and "C.IVbis" all count as bank groups.
-            If rs1.Fields("Idmastro").Value = 3 And rs1.Fields("IdGruppi").Value Like "C.IV*" Then
+            If IsNt(rs1.Fields("Idmastro").Value) = False AndAlso IsNt(rs1.Fields("IdGruppi").Value) = False AndAlso rs1.Fields("Idmastro").Value = 3 AndAlso rs1.Fields("IdGruppi").Value Like "C.IV*" Then
                 w = True
             End If
         End If
@@ -81,13 +81,13 @@ Partial Module Funzioni_leggi_conto_fornitori
                 ' Every account F_Banca accepts (mastro 3, group "C.IV...") also matches here,
                 ' because "C.IV*" is a subset of "C.*". An account can therefore be both a bank
                 ' and a financial debt.
-                If rs1.Fields("Idmastro").Value = 3 And rs1.Fields("IdGruppi").Value Like "C.*" Then
+                If rs1.Fields("Idmastro").Value = 3 AndAlso IsNt(rs1.Fields("IdGruppi").Value) = False AndAlso rs1.Fields("IdGruppi").Value Like "C.*" Then
                     w = True
                 End If
                 ' The two tests are independent and either can set w. For example, mastro 2 with
                 ' group "D.3" is true, while mastro 3 with group "D.3" is false here but true in
                 ' F_Risconto.
-                If rs1.Fields("Idmastro").Value = 2 And rs1.Fields("IdGruppi").Value Like "D.*" Then
+                If rs1.Fields("Idmastro").Value = 2 AndAlso IsNt(rs1.Fields("IdGruppi").Value) = False AndAlso rs1.Fields("IdGruppi").Value Like "D.*" Then
                     w = True
                 End If
             End If
@@ -110,10 +110,10 @@ Partial Module Funzioni_leggi_conto_fornitori
                 ' Uses the same mastro 3 / mastro 2 split as F_DebitoFin, with each group letter
                 ' shifted one step later. Mastro 3 with group "C.x" is a debt, and mastro 3 with
                 ' group "D.x" is a deferral.
-                If rs1.Fields("Idmastro").Value = 3 And rs1.Fields("IdGruppi").Value Like "D.*" Then
+                If rs1.Fields("Idmastro").Value = 3 AndAlso IsNt(rs1.Fields("IdGruppi").Value) = False AndAlso rs1.Fields("IdGruppi").Value Like "D.*" Then
                     w = True
                 End If
-                If rs1.Fields("Idmastro").Value = 2 And rs1.Fields("IdGruppi").Value Like "E.*" Then
+                If rs1.Fields("Idmastro").Value = 2 AndAlso IsNt(rs1.Fields("IdGruppi").Value) = False AndAlso rs1.Fields("IdGruppi").Value Like "E.*" Then
                     w = True
                 End If
             End If
