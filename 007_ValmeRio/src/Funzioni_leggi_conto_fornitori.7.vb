@@ -130,7 +130,7 @@ ERR_F_TipoAnagraficaDebito:
 
         rs.Open(Ssql, cn, adOpenKeyset, adLockPessimistic)
         If rs.EOF = False Then
-            F_NomeAn = rs("NomeSocietà").Value
+            If Not IsDBNull(rs("NomeSocietà").Value) Then F_NomeAn = rs("NomeSocietà").Value
         End If
         rs.Close()
 
@@ -238,12 +238,12 @@ errore:
                 If rs_1.EOF = False Then
                     rs("idconto").Value = rs_1("idconto").Value
                     rs.Update()
-                    F_ContoCompensazioni = rs("idconto").Value
+                    If Not IsNt(rs("idconto").Value) Then F_ContoCompensazioni = rs("idconto").Value
                 End If
                 rs_1.Close()
             End If
             ' This reads the stored value again whichever branch ran, so it decides the result.
-            F_ContoCompensazioni = rs("idconto").Value
+            If Not IsNt(rs("idconto").Value) Then F_ContoCompensazioni = rs("idconto").Value
         End If
         rs.Close()
 
@@ -419,8 +419,8 @@ errore:
             ' this is a write, not only a read.
             rs.Fields("Description").Value = "Crediti vs Enti Finanziatori Italia"
             If Not IsNt(rs("idconto").Value) Then Id_ContoCreditiDonor = rs("idconto").Value
+            rs.Update()
         End If
-        rs.Update()
         rs.Close()
     End Function
     Function Id_ContoCreditiDonorLoco() As Double
@@ -438,8 +438,8 @@ errore:
                 rs.Fields("idconto").Value = Id_ContoCreditiTerziMM()
                 Id_ContoCreditiDonorLoco = rs("idconto").Value
             End If
+            rs.Update()
         End If
-        rs.Update()
         rs.Close()
     End Function
 
