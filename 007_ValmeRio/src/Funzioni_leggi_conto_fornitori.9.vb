@@ -213,11 +213,10 @@ Partial Module Funzioni_leggi_conto_fornitori
     Public Sub IdContoLeggiTransf(ByRef CassaLoco As Object, ByRef BancaLoco As Object)
         'codice univoco verificato ok
         Dim rs As New ADODB.Recordset
-        Ssql = "select * from TabellaContiUtiliTransfersHq where id >9"
+        Ssql = "select * from TabellaContiUtiliTransfersHq where id >9 order by id"
         rs.Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         ' As in IdgruppoLeggiCash, the first row with id above 9 is taken as local cash and the
-        ' next as local bank. Here rows come in the order the database returns them, since no
-        ' ORDER BY is given.
+        ' next as local bank. Rows are ordered by id.
         rs.MoveFirst()
         If IsNothing.IsNt(rs.Fields("idconto").Value) = False Then
             CassaLoco = rs.Fields("idconto").Value
