@@ -238,7 +238,7 @@ Partial Module GestioneBilanci
         vSQLText = vSQLText & vbCrLf & " having Sum(eurodepositi-EuroPrelievi) <> 0 "
 
         ' Second section: general balances from project 10000001 in mastri 1 and 4, plus any
-        ' account in area 4 or 5 whatever its project.
+        ' account of those mastri in area 4 or 5 whatever its project.
         vSQLText = vSQLText & vbCrLf & " UNION SELECT  TOP (100) PERCENT "
         vSQLText = vSQLText & vbCrLf & "'" & ValutaSql & "' as IsoValuta , "
         vSQLText = vSQLText & vbCrLf & "'" & DataIni & "' as Inizio , "
@@ -289,6 +289,7 @@ Partial Module GestioneBilanci
         vSQLText = vSQLText & vbCrLf & "        LEFT JOIN  AreaBilOng "
         vSQLText = vSQLText & vbCrLf & "        LEFT JOIN AreeBilanci ON AreaBilOng.IdAreaBil = AreeBilanci.IdAreaBil "
         vSQLText = vSQLText & vbCrLf & "           ON  P.IDConto = AreaBilOng.IdConto"
+        If IsNothing.IsNt(Id_Area) = False Then vSQLText = vSQLText & " AND AreaBilOng.IdAreaBil = " & Id_Area
         vSQLText = vSQLText & vbCrLf & "         LEFT Join GruppiCogeRiclCee ON gruppicoge.IdGruppi = GruppiCogeRiclCee.IdCodice AND"
         vSQLText = vSQLText & vbCrLf & "         GruppiCoge.IDMacro = GruppiCogeRiclCee.IDMacroContiCoge"
         vSQLText = vSQLText & vbCrLf & " WHERE "
@@ -484,6 +485,8 @@ Partial Module GestioneBilanci
         vSQLText = vSQLText & vbCrLf & "        INNER JOIN  AreaBilOng "
         vSQLText = vSQLText & vbCrLf & "        INNER JOIN AreeBilanci ON AreaBilOng.IdAreaBil = AreeBilanci.IdAreaBil "
         vSQLText = vSQLText & vbCrLf & "           ON  P.IDConto = AreaBilOng.IdConto"
+        ' With Id_Area set the area is not grouped, so an account listed under several areas is joined once.
+        If IsNothing.IsNt(Id_Area) = False Then vSQLText = vSQLText & " AND AreaBilOng.idAutonumber = (SELECT MIN(X.idAutonumber) FROM AreaBilOng X INNER JOIN AreeBilanci Y ON X.IdAreaBil = Y.IdAreaBil WHERE X.IdConto = P.IDConto)"
         vSQLText = vSQLText & vbCrLf & "         LEFT Join GruppiCogeRiclCee ON gruppicoge.IdGruppi = GruppiCogeRiclCee.IdCodice AND"
         vSQLText = vSQLText & vbCrLf & "         GruppiCoge.IDMacro = GruppiCogeRiclCee.IDMacroContiCoge"
         vSQLText = vSQLText & vbCrLf & " WHERE "
