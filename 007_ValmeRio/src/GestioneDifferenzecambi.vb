@@ -134,7 +134,8 @@ L1:
         Resume Next
     End Sub
     ''' <summary>
-    ''' Same as Applica_InforEuroDCT, but the update is not limited by year, project or office.
+    ''' Same as Applica_InforEuroDCT, but the update is limited by the group's year only, not by
+    ''' project or office.
     ''' </summary>
     Public Sub Applica_InforEuroDifC(ByRef DataInizio As Date, ByRef DataFine As Date, ByRef DataF As Integer, Optional ByRef C_sede As Double = Nothing)
         Dim x As Integer
@@ -205,10 +206,15 @@ L1:
                 sql += vbCrLf & ", eurodepositiInforEuro=round(importodepositi*10000/ " & numtasso & ", 2)"
                 sql += vbCrLf & " Where "
 
-                ' Only the currency limits the update, so each pass rewrites every row of that
-                ' currency. When a currency appears in several years, the last group read sets the
-                ' stored values.
-                sql += vbCrLf & "   (idValuta =" & x & ")"
+                If (DataF <> 1) Then
+                    sql += vbCrLf & " (datatransazione "
+                Else
+                    sql += vbCrLf & "  (DataFattura "
+                End If
+                sql += vbCrLf & " between  " & StringaData(appDaTaInzio) & " and  " & StringaData(appDaTaFine) & ")"
+                ' This rewrites the rows of the currency in the group's year, in every project
+                ' and office.
+                sql += vbCrLf & " and (idValuta =" & x & ")"
                 cn.Execute(sql)
             End If
             rrcd30.MoveNext()
