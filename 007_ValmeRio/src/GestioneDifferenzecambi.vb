@@ -183,11 +183,11 @@ L1:
             x = rrcd30.Fields("IdValuta").Value
             ValutaSql = F_ValutaIso(x)
 
-            Dim tasso As Double
-            Dim numtasso As Long
-            Dim appDaTaFine As Date
-            Dim Anno2 As String
-            Dim appDaTaInzio As Date
+            Dim tasso As Double = 0
+            Dim numtasso As Long = 0
+            Dim appDaTaFine As Date = Nothing
+            Dim Anno2 As String = ""
+            Dim appDaTaInzio As Date = Nothing
 
             Anno2 = rrcd30.Fields("Periodo").Value
             appDaTaFine = DateSerial(CInt(Anno2), 12, 31)
@@ -284,11 +284,11 @@ L1:
             x = rrcd30.Fields("IdValuta").Value
             ValutaSql = F_ValutaIso(x)
 
-            Dim tasso As Double
-            Dim numtasso As Long
-            Dim appDaTaFine As Date
-            Dim Anno2 As String
-            Dim appDaTaInzio As Date
+            Dim tasso As Double = 0
+            Dim numtasso As Long = 0
+            Dim appDaTaFine As Date = Nothing
+            Dim Anno2 As String = ""
+            Dim appDaTaInzio As Date = Nothing
 
             Anno2 = rrcd30.Fields("Periodo").Value
             appDaTaFine = DateSerial(CInt(Anno2), 12, 31)
@@ -390,11 +390,11 @@ L1:
             Dim ValutaSql As String
             ValutaSql = F_ValutaIso(x)
 
-            Dim tasso As Double
-            Dim numtasso As Long
-            Dim appDaTaFine As Date
-            Dim Anno2 As String
-            Dim appDaTaInzio As Date
+            Dim tasso As Double = 0
+            Dim numtasso As Long = 0
+            Dim appDaTaFine As Date = Nothing
+            Dim Anno2 As String = ""
+            Dim appDaTaInzio As Date = Nothing
 
             Anno2 = rrcd30.Fields("Periodo").Value
             appDaTaFine = DateSerial(CInt(Anno2), 12, 31)
