@@ -33,7 +33,7 @@ Partial Module GestioneBilanci
 
         ' UNION matches columns by position. All three SELECTs must therefore add the same
         ' columns, optional ones included, in the same order and under the same conditions. UNION
-        ' also drops rows that are identical across sections.
+        ' ALL keeps rows that are identical across sections.
         vSQLText = "Create view EstrazioneBilancioRpt as ("
         vSQLText = vSQLText & vbCrLf & " SELECT  TOP (100) PERCENT "
         vSQLText = vSQLText & vbCrLf & "'" & ValutaSql & "' as IsoValuta , "
@@ -239,7 +239,7 @@ Partial Module GestioneBilanci
 
         ' Second section: general balances from project 10000001 in mastri 1 and 4, plus any
         ' account of those mastri in area 4 or 5 whatever its project.
-        vSQLText = vSQLText & vbCrLf & " UNION SELECT  TOP (100) PERCENT "
+        vSQLText = vSQLText & vbCrLf & " UNION ALL SELECT  TOP (100) PERCENT "
         vSQLText = vSQLText & vbCrLf & "'" & ValutaSql & "' as IsoValuta , "
         vSQLText = vSQLText & vbCrLf & "'" & DataIni & "' as Inizio , "
         vSQLText = vSQLText & vbCrLf & "'" & DataFin & "' as Fine , "
@@ -440,7 +440,7 @@ Partial Module GestioneBilanci
 
         ' Third section: mastri 2, 3 and above 4, with no project range filter. The INNER JOINs
         ' keep only accounts listed in AreaBilOng whose area exists in AreeBilanci.
-        vSQLText = vSQLText & vbCrLf & "  UNION SELECT  TOP (100) PERCENT "
+        vSQLText = vSQLText & vbCrLf & "  UNION ALL SELECT  TOP (100) PERCENT "
         vSQLText = vSQLText & vbCrLf & "'" & ValutaSql & "' as IsoValuta , "
         vSQLText = vSQLText & vbCrLf & "'" & DataIni & "' as Inizio , "
         vSQLText = vSQLText & vbCrLf & "'" & DataFin & "' as Fine , "
