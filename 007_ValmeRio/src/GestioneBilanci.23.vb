@@ -13,8 +13,8 @@ Partial Module GestioneBilanci
         If IsNothing.IsNt(DataIni) = True Then Exit Sub
         If IsNothing.IsNt(DataFin) = True Then Exit Sub
         If IsNothing.IsNt(IsoValuta) = True Then Exit Sub
-        ' From here any failing statement jumps to errGest, which resumes at the statement after
-        ' it, so the sub never reports an error to its caller.
+        ' Until the create any failing statement jumps to errGest, which resumes at the statement
+        ' after it.
         On Error GoTo errGest
 
         Dim vSQLText As String
@@ -625,10 +625,9 @@ Partial Module GestioneBilanci
         ' Closes the parenthesis opened after "Create view EstrazioneBilancioRpt as".
         vSQLText = vSQLText & vbCrLf & " ) "
 
-        On Error GoTo errGest
-        ' Creates the view. A failure here also resumes silently, leaving no view because the old
-        ' one was already dropped.
-        EseguiSqlComm(vSQLText)
+        On Error GoTo 0
+        ' Creates the view. A failure here reaches the caller, as the old view was already dropped.
+        cn.Execute(vSQLText)
         Exit Sub
 
 errGest:
