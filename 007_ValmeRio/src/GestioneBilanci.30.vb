@@ -121,7 +121,8 @@ Partial Module GestioneBilanci
         ' From here to the end of the Sub, any failing statement is skipped and execution
         ' continues with the next one, except a failed update of this first leg: it runs with
         ' rrcd4.Update, as Cn_rrcd1Update swallows its own errors, and its error is passed to
-        ' the caller. This also covers the other updates and the whole second pair.
+        ' the caller. This also covers the other updates and the second pair, whose first leg is
+        ' handled the same way.
         On Error Resume Next
         ' idValuta is set to 1001 above, so the importo fields always copy the euro fields after
         ' the sign split. The two sets of fields therefore hold the same amounts.
@@ -330,7 +331,17 @@ Partial Module GestioneBilanci
             .Fields("TassoCambio").Value = 1
         End With
 
-        Cn_rrcd1Update(rrcd4)
+        ' As in the first pair, a failed first leg stops before its counter-entry.
+        Err.Clear()
+        rrcd4.Update()
+        If Err.Number <> 0 Then
+            Dim errNumero2 As Integer = Err.Number
+            Dim errDescrizione2 As String = Err.Description
+            If rrcd4.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
+            rrcd4.Close()
+            On Error GoTo 0
+            Err.Raise(errNumero2, , errDescrizione2)
+        End If
 
         rrcd4.AddNew()
         If C_Progetto = 10000001 Then
