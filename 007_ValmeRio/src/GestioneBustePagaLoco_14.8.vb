@@ -1375,7 +1375,7 @@ CalcoliStipendio:
                 If Len("Advance " & collaboratore & " " & CampoDes.Text) < 61 Then
                     .Fields("Description").Value = "Advance " & collaboratore & " " & CampoDes.Text
                 Else
-                    .Fields("Description").Value = Mid("Pag." & collaboratore & " " & CampoDes.Text, 1, 60)
+                    .Fields("Description").Value = Mid("Advance " & collaboratore & " " & CampoDes.Text, 1, 60)
                 End If
 
                 .Fields("Ref_Nr").Value = Ref_Nr.Text
