@@ -1,0 +1,102 @@
+Imports System.Windows.Forms
+Imports Xunit
+
+''' <summary>
+''' Slips of issue 78 in the local payslips: the correction did not take back a payment whose
+''' amount was cleared, and the payment of local charges (GestioneBustePagaLocoPagOneriLocali)
+''' asked for a misspelled column, so its list of banks stayed empty.
+''' </summary>
+Public Class SvisteIssue78eTests
+    Inherits Contabilita
+    Implements IClassFixture(Of Azienda)
+
+    Public Sub New(ditta As Azienda)
+        MyBase.New(ditta)
+        If Azienda.Sql(ditta.Db, "select * from gruppicoge where IDGruppo = 60").Rows.Count = 0 Then
+            Azienda.Sql(ditta.Db, "insert into gruppicoge (IDGruppo, IdGruppi, Gruppi, category, IDMacro) values (60, 'B.7', @p0, 'C', 1)", "Servizi")
+        End If
+        Azienda.Campo("AbilitazioneUtente", "AB_Personale") = True
+    End Sub
+
+    ''' <summary>A local payslip of 1000 with IRPEF 100, paid 900 from Nairobi's bank
+    ''' (GestioneBustePagaLoco), is opened in its correction; the payment is picked from its grid,
+    ''' its amount cleared and the slip saved (Command2): the payment's two rows and its payment
+    ''' row are gone (the save left early without an amount, so they stayed).</summary>
+    <Fact>
+    Public Sub UnPagamentoSvuotatoInCorrezioneVieneTolto()
+        ' Local staff (type 7) on account 420, salaries on 411.
+        For Each voce In {New Object() {411, "Salari locali", 1}, New Object() {420, "Personale locale", 2}}
+            Azienda.Sql(Ditta.Db, NuovoConto, voce(0), voce(1), "B.7." & CStr(voce(0)), voce(2))
+        Next
+        OneriLocali()
+        Azienda.Sql(Ditta.Db, "insert into tipoanagrafica (IdTipoAnagrafica, TipoAnagrafe, IDConto, idconto1) values (7, @p0, 420, 420)", "Personale locale")
+        Azienda.Sql(Ditta.Db, "insert into contatti (IdContatto, NomeSocietà, IdTipoAnagrafica, IdSede) values (47, @p0, 7, 1)", "Joseph Otieno")
+        Azienda.Sql(Ditta.Db, "update elencosedi set IdStato = 1 where IdStato is null")
+        Azienda.ModaliChiuse(Sub() Azienda.Chiama("TreatForms", "LoadForm", "GestioneBustePagaLoco", True))
+        Dim f = Azienda.Maschera("GestioneBustePagaLoco_14")
+        Azienda.ModaliChiuse(
+            Sub()
+                Scegli(f, "DcContatti", 47)
+                Scegli(f, "DCProgetto", 10000001)
+                Scegli(f, "DCSede", 1)
+                Scegli(f, "DCBItem", 411)
+                Scegli(f, "DcValuta", 1001)
+                Controllo(f, "Databusta").Text = "28/06/2024"
+                Controllo(f, "DataReport").Text = "28/06/2024"
+                Controllo(f, "CampoDes").Text = "Stipendio giugno"
+                For Each campo In {New String() {"Eurodepositi", "1000"}, New String() {"IrpefLorda", "100"}}
+                    Controllo(f, campo(0)).Text = campo(1)
+                    Azienda.Evento(Controllo(f, campo(0)), "OnKeyPress", New KeyPressEventArgs(ChrW(13)))
+                Next
+                Azienda.Evento(Controllo(f, "DcBanca"), "OnEnter", EventArgs.Empty)
+                Scegli(f, "DcBanca", 110)
+                Controllo(f, "Acconti").Text = "900"
+            End Sub)
+        Clic(f, "Command2")
+        Dim numero = CInt(Azienda.Sql(Ditta.Db, "select NumeroTransazione from bustetesta where IDContatto = 47").Rows(0)(0))
+        Dim pagamento = CInt(Azienda.Sql(Ditta.Db, "select NumeroTransazione from bustetestapagamento").Rows(0)(0))
+        Assert.Equal("110:0-900 420:900-0", Movimenti(pagamento))
+        Azienda.ChiudiForm()
+        Correggi(numero)
+        Dim correzione = Azienda.Maschera("GestioneBustePagaLocoCorrezione_14")
+        Dim g = CType(Controllo(correzione, "DataGrid2"), DataGridView)
+        g.CurrentCell = g.Rows(0).Cells.Cast(Of DataGridViewCell).First(Function(c) c.Visible)
+        Azienda.ModaliChiuse(Sub() Azienda.Evento(g, "OnDoubleClick", EventArgs.Empty))
+        Assert.Equal(CStr(pagamento), Controllo(correzione, "N_Pagamento").Text)
+        Controllo(correzione, "Acconti").Text = ""
+        Assert.Empty(Clic(correzione, "Command2"))
+        Assert.Equal("", Movimenti(pagamento))
+        Assert.Equal(0, Azienda.Sql(Ditta.Db, "select * from bustetestapagamento").Rows.Count)
+    End Sub
+
+    ''' <summary>The payment of local charges, opened and given the project ONG: its list of banks
+    ''' holds Nairobi's bank, with no message (the query named NomeContom).</summary>
+    <Fact>
+    Public Sub IlPagamentoDegliOneriLocaliElencaLeBanche()
+        OneriLocali()
+        Dim f = Apri("GestioneBustePagaLocoPagOneriLocali")
+        Dim messaggi = Azienda.ModaliChiuse(Sub() Scegli(f, "DcProgetto", 10000001))
+        Assert.Empty(messaggi)
+        Dim banche = CType(Controllo(f, "DCBanca"), ComboBox)
+        Assert.Contains(110, banche.Items.Cast(Of DataRowView).Select(Function(r) CInt(r("idconto"))))
+    End Sub
+
+    Private Const NuovoConto = "insert into conti (IdConto, NomeConto, ContoReport, IdChiave, IdProgetto, IdGruppoCoge, idgruppi, IdMastro, IDTipoConto) values (@p0, @p1, @p2, @p2, 10000001, 60, 'B.7', @p3, 1)"
+
+    ''' <summary>The local charges' account 430, row 18 of the payroll's accounts.</summary>
+    Private Sub OneriLocali()
+        If Azienda.Sql(Ditta.Db, "select IdConto from conti where IdConto = 430").Rows.Count > 0 Then Return
+        Azienda.Sql(Ditta.Db, NuovoConto, 430, "Oneri locali", "B.7.430", 2)
+        Azienda.Sql(Ditta.Db, "insert into bustetabellacontiutili (ID, IDConto, Description) values (18, 430, @p0)", "Oneri locali")
+    End Sub
+
+    Private Shared Function Correggi(numero As Integer) As List(Of String)
+        Dim elenco = Apri("correzione_contabilità")
+        Controllo(elenco, "Text1").Text = CStr(numero)
+        Scegli(elenco, "DataCombo1", 1)
+        Dim g = CType(Controllo(elenco, "DataGrid1"), DataGridView)
+        g.CurrentCell = g.Rows.Cast(Of DataGridViewRow).First(Function(r) CInt(r.Cells("NumeroTransazione").Value) = numero).Cells(0)
+        Azienda.Evento(g, "OnDoubleClick", EventArgs.Empty)
+        Return Clic(elenco, "Command1")
+    End Function
+End Class
