@@ -12,7 +12,7 @@ Partial Class Gestione_budget
 
 			' The "+ 0" forces numeric addition on the converted values before the rate test and
 			' the division.
-			If Not IsNt(CDbl(RateOfExchange.Text) + 0) Then
+			If IsNumeric(RateOfExchange.Text) AndAlso Not IsNt(CDbl(RateOfExchange.Text) + 0) Then
 				Salvataggio("expenses_2_1", CDbl(Budget_2_1.Text) + 0)
 				' Under a set rate the typed amount goes to expenses_2_1 and budget_2_1 gets it
 				' divided by the rate, e.g. 1000 at rate 4 gives 250.
@@ -52,7 +52,7 @@ Partial Class Gestione_budget
 
 			Me.Cursor = System.Windows.Forms.Cursors.AppStarting
 			' Without a rate the text is saved as typed, not converted to a number first.
-			If Not IsNt(CDbl(RateOfExchange.Text) + 0) Then
+			If IsNumeric(RateOfExchange.Text) AndAlso Not IsNt(CDbl(RateOfExchange.Text) + 0) Then
 				Salvataggio("expenses_1_2", CDbl(Budget_1_2.Text) + 0)
 				Salvataggio("budget_1_2", CStr((CDbl(Budget_1_2.Text) + 0) / (CDbl(RateOfExchange.Text) + 0)))
 			Else
@@ -85,7 +85,7 @@ Partial Class Gestione_budget
 
 			Me.Cursor = System.Windows.Forms.Cursors.AppStarting
 
-			If Not IsNt(CDbl(RateOfExchange.Text) + 0) Then
+			If IsNumeric(RateOfExchange.Text) AndAlso Not IsNt(CDbl(RateOfExchange.Text) + 0) Then
 				Salvataggio("expenses_2_2", CDbl(Budget_2_2.Text) + 0)
 				Salvataggio("budget_2_2", CStr((CDbl(Budget_2_2.Text) + 0) / (CDbl(RateOfExchange.Text) + 0)))
 			Else
@@ -115,7 +115,7 @@ Partial Class Gestione_budget
 		If IsNumeric(Budget_1_3.Text) Then
 
 			Me.Cursor = System.Windows.Forms.Cursors.AppStarting
-			If Not IsNt(CDbl(RateOfExchange.Text) + 0) Then
+			If IsNumeric(RateOfExchange.Text) AndAlso Not IsNt(CDbl(RateOfExchange.Text) + 0) Then
 				Salvataggio("expenses_1_3", CDbl(Budget_1_3.Text) + 0)
 				Salvataggio("budget_1_3", CStr((CDbl(Budget_1_3.Text) + 0) / (CDbl(RateOfExchange.Text) + 0)))
 			Else
@@ -144,7 +144,7 @@ Partial Class Gestione_budget
 		If IsNumeric(Budget_2_3.Text) Then
 
 			Me.Cursor = System.Windows.Forms.Cursors.AppStarting
-			If Not IsNt(CDbl(RateOfExchange.Text) + 0) Then
+			If IsNumeric(RateOfExchange.Text) AndAlso Not IsNt(CDbl(RateOfExchange.Text) + 0) Then
 				Salvataggio("expenses_2_3", CDbl(Budget_2_3.Text) + 0)
 				Salvataggio("budget_2_3", CStr((CDbl(Budget_2_3.Text) + 0) / (CDbl(RateOfExchange.Text) + 0)))
 			Else
@@ -173,7 +173,7 @@ Partial Class Gestione_budget
 		If IsNumeric(Budget_1_4.Text) Then
 
 			Me.Cursor = System.Windows.Forms.Cursors.AppStarting
-			If Not IsNt(CDbl(RateOfExchange.Text) + 0) Then
+			If IsNumeric(RateOfExchange.Text) AndAlso Not IsNt(CDbl(RateOfExchange.Text) + 0) Then
 				Salvataggio("expenses_1_4", CDbl(Budget_1_4.Text) + 0)
 				Salvataggio("budget_1_4", CStr((CDbl(Budget_1_4.Text) + 0) / (CDbl(RateOfExchange.Text) + 0)))
 			Else
@@ -203,7 +203,7 @@ Partial Class Gestione_budget
 		If IsNumeric(Budget_2_4.Text) Then
 
 			Me.Cursor = System.Windows.Forms.Cursors.AppStarting
-			If Not IsNt(CDbl(RateOfExchange.Text) + 0) Then
+			If IsNumeric(RateOfExchange.Text) AndAlso Not IsNt(CDbl(RateOfExchange.Text) + 0) Then
 				Salvataggio("expenses_2_4", CDbl(Budget_2_4.Text) + 0)
 				Salvataggio("budget_2_4", CStr((CDbl(Budget_2_4.Text) + 0) / (CDbl(RateOfExchange.Text) + 0)))
 			Else
@@ -233,7 +233,7 @@ Partial Class Gestione_budget
 		If IsNumeric(Budget_1_5.Text) Then
 
 			Me.Cursor = System.Windows.Forms.Cursors.AppStarting
-			If Not IsNt(CDbl(RateOfExchange.Text) + 0) Then
+			If IsNumeric(RateOfExchange.Text) AndAlso Not IsNt(CDbl(RateOfExchange.Text) + 0) Then
 				Salvataggio("expenses_1_5", CDbl(Budget_1_5.Text) + 0)
 				Salvataggio("budget_1_5", CStr((CDbl(Budget_1_5.Text) + 0) / (CDbl(RateOfExchange.Text) + 0)))
 			Else
@@ -273,7 +273,7 @@ Partial Class Gestione_budget
 		If IsNumeric(Budget_1_6.Text) Then
 
 			Me.Cursor = System.Windows.Forms.Cursors.AppStarting
-			If Not IsNt(CDbl(RateOfExchange.Text) + 0) Then
+			If IsNumeric(RateOfExchange.Text) AndAlso Not IsNt(CDbl(RateOfExchange.Text) + 0) Then
 				Salvataggio("expenses_1_6", CDbl(Budget_1_6.Text) + 0)
 				Salvataggio("budget_1_6", CStr((CDbl(Budget_1_6.Text) + 0) / (CDbl(RateOfExchange.Text) + 0)))
 			Else
@@ -302,7 +302,7 @@ Partial Class Gestione_budget
 		If IsNumeric(Budget_2_6.Text) Then
 
 			Me.Cursor = System.Windows.Forms.Cursors.AppStarting
-			If Not IsNt(CDbl(RateOfExchange.Text) + 0) Then
+			If IsNumeric(RateOfExchange.Text) AndAlso Not IsNt(CDbl(RateOfExchange.Text) + 0) Then
 				Salvataggio("expenses_2_6", CDbl(Budget_2_6.Text) + 0)
 				Salvataggio("budget_2_6", CStr((CDbl(Budget_2_6.Text) + 0) / (CDbl(RateOfExchange.Text) + 0)))
 			Else
@@ -338,7 +338,7 @@ Partial Class Gestione_budget
 		If IsNumeric(BudgetApproved.Text) Then
 
 			Me.Cursor = System.Windows.Forms.Cursors.AppStarting
-			If Not IsNt(CDbl(RateOfExchange.Text) + 0) Then
+			If IsNumeric(RateOfExchange.Text) AndAlso Not IsNt(CDbl(RateOfExchange.Text) + 0) Then
 				Salvataggio("BudgetProposal", CDbl(BudgetApproved.Text) + 0)
 				' BudgetProposal keeps the typed amount, while budgetapproved gets it divided by
 				' the rate and rounded to two decimals, e.g. 1000 at rate 3 gives 333,33.
