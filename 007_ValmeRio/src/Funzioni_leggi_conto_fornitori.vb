@@ -66,8 +66,7 @@ Dim Data2 As Date
 Dim DataF As Date
 DataF = DateSerial(Year(F_DataBilancio), Month(F_DataBilancio), Day(F_DataBilancio))
 
-' A failed delete below jumps back here and the yearly sequence restarts from the first of January
-' 2000.
+' A failed yearly delete is skipped; the next pass, with a later cutoff, covers the same rows.
 salta:
 Data2 = DateSerial(2000, 1, 1)
 
@@ -77,7 +76,7 @@ Do Until Data2 > DataF
 
 Sql = "delete from partitadoppia where "
 Sql = Sql & " datatransazione < " & StringaData(Data2)
-On Error GoTo salta
+On Error Resume Next
 EseguiSqlComm(Sql)
 
 Data2 = DateSerial(Year(Data2) + 1, 1, 1)
@@ -85,7 +84,7 @@ Loop
 
 Sql = "delete from partitadoppia where "
 Sql = Sql & " datatransazione < " & MinoreStringaData(DataF)
-On Error GoTo salta
+On Error Resume Next
 EseguiSqlComm(Sql)
 ' From here on a failing delete is skipped and the remaining purges still run.
 On Error Resume Next
@@ -193,7 +192,7 @@ Ssql = Ssql & " order by idcodice"
     RR = New ADODB.Recordset
     RR.Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
     If RR.EOF = False Then
-        F_Cee = RR.Fields("conto").Value
+        If IsNt(RR.Fields("conto").Value) = False Then F_Cee = RR.Fields("conto").Value
     End If
     RR.Close()
     RR = Nothing
@@ -397,7 +396,7 @@ Dim RR As ADODB.Recordset
     RR = New ADODB.Recordset
 
 F_StatoContatto = 1
-If IsNt(Id_Progetto) = True Then Exit Function
+If IsNt(C_Contatto) = True Then Exit Function
     Ssql = "select * from contatti"
     Ssql = Ssql & " where idcontatto =" & NumeroSql(C_Contatto)
 
