@@ -350,7 +350,7 @@ Partial Class Gestionebustepagadipendenti_14
         Exit Sub
     End Sub
     Private Sub ImponibileInail_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ImponibileInail.Enter
-        If IsNt(ImponibileInail.Text) = True Then ImponibileInail.Text = FormatNumber(Emolumentolordo.Text, 2)
+        If IsNt(ImponibileInail.Text) = True AndAlso IsNumeric(Emolumentolordo.Text) Then ImponibileInail.Text = FormatNumber(Emolumentolordo.Text, 2)
         With ImponibileInail
             .Select(0, Len(.Text))
         End With

@@ -35,7 +35,7 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
     Private Sub ImponibileInail_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ImponibileInail.Enter
         ' An empty base is prefilled from gross pay. Selecting all the text lets typing replace
         ' the suggestion.
-        If IsNt(ImponibileInail.Text) Then ImponibileInail.Text = FormatNumber(Emolumentolordo.Text, 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
+        If IsNt(ImponibileInail.Text) AndAlso IsNumeric(Emolumentolordo.Text) Then ImponibileInail.Text = FormatNumber(Emolumentolordo.Text, 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
         With ImponibileInail
             .Select(0, Len(.Text))
         End With
@@ -56,7 +56,7 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
     End Sub
     Private Sub ImponibileInps_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ImponibileInps.Enter
         ' An empty base is prefilled from gross pay, the same as the insurance base.
-        If IsNt(ImponibileInps.Text) Then ImponibileInps.Text = FormatNumber(Emolumentolordo.Text, 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
+        If IsNt(ImponibileInps.Text) AndAlso IsNumeric(Emolumentolordo.Text) Then ImponibileInps.Text = FormatNumber(Emolumentolordo.Text, 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
         With ImponibileInps
             .Select(0, Len(.Text))
         End With
