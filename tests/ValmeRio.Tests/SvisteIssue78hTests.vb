@@ -5,7 +5,8 @@ Imports Xunit
 ''' Slips of issue 78 in the yearly financial plan of project 10000001 (Gestione_PrevisionaleAnno):
 ''' the list of contribution types offered type 7 twice and never type 3, the carry-over from
 ''' earlier years summed the rows of every project, and a filter from the summary showed row 0
-''' highlighted with the detail of the row that was current.
+''' highlighted with the detail of the row that was current; and the payslip form's INPS base box
+''' (Gestionebustepagadipendenti_14) threw when entered before the gross pay.
 ''' </summary>
 Public Class SvisteIssue78hTests
     Inherits Contabilita
@@ -79,5 +80,17 @@ Public Class SvisteIssue78hTests
         Azienda.Campo("Funzioni_leggi_conto_fornitori", "FiltroConto") = "x"
         CallByName(f, "DataGridFiltra", CallType.Method)
         Assert.Equal(prima, Controllo(f, "DCAttivita").Text)
+    End Sub
+
+    ''' <summary>Gestionebustepagadipendenti_14.eventi: entering the empty INPS base box before the
+    ''' gross pay is typed leaves it empty (the conversion of the empty gross pay threw out of the
+    ''' handler).</summary>
+    <Fact>
+    Public Sub LaBaseInpsVuotaSenzaLordoNonFermaLaBusta()
+        Dim f = Azienda.Maschera("Gestionebustepagadipendenti_14")
+        Controllo(f, "Emolumentolordo").Text = ""
+        Controllo(f, "ImponibileInps").Text = ""
+        Azienda.Evento(Controllo(f, "ImponibileInps"), "OnEnter", EventArgs.Empty)
+        Assert.Equal("", Controllo(f, "ImponibileInps").Text)
     End Sub
 End Class
