@@ -13,8 +13,8 @@ Partial Module GestioneBilanci
         If IsNothing.IsNt(DataIni) = True Then Exit Sub
         If IsNothing.IsNt(DataFin) = True Then Exit Sub
         If IsNothing.IsNt(IsoValuta) = True Then Exit Sub
-        ' From here any failing statement jumps to errGest, which resumes at the statement after
-        ' it, so the sub never reports an error to its caller.
+        ' Until the create any failing statement jumps to errGest, which resumes at the statement
+        ' after it.
         On Error GoTo errGest
 
         Dim vSQLText As String
@@ -33,7 +33,7 @@ Partial Module GestioneBilanci
 
         ' UNION matches columns by position. All three SELECTs must therefore add the same
         ' columns, optional ones included, in the same order and under the same conditions. UNION
-        ' also drops rows that are identical across sections.
+        ' ALL keeps rows that are identical across sections.
         vSQLText = "Create view EstrazioneBilancioRpt as ("
         vSQLText = vSQLText & vbCrLf & " SELECT  TOP (100) PERCENT "
         vSQLText = vSQLText & vbCrLf & "'" & ValutaSql & "' as IsoValuta , "
@@ -238,8 +238,8 @@ Partial Module GestioneBilanci
         vSQLText = vSQLText & vbCrLf & " having Sum(eurodepositi-EuroPrelievi) <> 0 "
 
         ' Second section: general balances from project 10000001 in mastri 1 and 4, plus any
-        ' account in area 4 or 5 whatever its project.
-        vSQLText = vSQLText & vbCrLf & " UNION SELECT  TOP (100) PERCENT "
+        ' account of those mastri in area 4 or 5 whatever its project.
+        vSQLText = vSQLText & vbCrLf & " UNION ALL SELECT  TOP (100) PERCENT "
         vSQLText = vSQLText & vbCrLf & "'" & ValutaSql & "' as IsoValuta , "
         vSQLText = vSQLText & vbCrLf & "'" & DataIni & "' as Inizio , "
         vSQLText = vSQLText & vbCrLf & "'" & DataFin & "' as Fine , "
@@ -289,6 +289,7 @@ Partial Module GestioneBilanci
         vSQLText = vSQLText & vbCrLf & "        LEFT JOIN  AreaBilOng "
         vSQLText = vSQLText & vbCrLf & "        LEFT JOIN AreeBilanci ON AreaBilOng.IdAreaBil = AreeBilanci.IdAreaBil "
         vSQLText = vSQLText & vbCrLf & "           ON  P.IDConto = AreaBilOng.IdConto"
+        If IsNothing.IsNt(Id_Area) = False Then vSQLText = vSQLText & " AND AreaBilOng.IdAreaBil = " & Id_Area
         vSQLText = vSQLText & vbCrLf & "         LEFT Join GruppiCogeRiclCee ON gruppicoge.IdGruppi = GruppiCogeRiclCee.IdCodice AND"
         vSQLText = vSQLText & vbCrLf & "         GruppiCoge.IDMacro = GruppiCogeRiclCee.IDMacroContiCoge"
         vSQLText = vSQLText & vbCrLf & " WHERE "
@@ -439,7 +440,7 @@ Partial Module GestioneBilanci
 
         ' Third section: mastri 2, 3 and above 4, with no project range filter. The INNER JOINs
         ' keep only accounts listed in AreaBilOng whose area exists in AreeBilanci.
-        vSQLText = vSQLText & vbCrLf & "  UNION SELECT  TOP (100) PERCENT "
+        vSQLText = vSQLText & vbCrLf & "  UNION ALL SELECT  TOP (100) PERCENT "
         vSQLText = vSQLText & vbCrLf & "'" & ValutaSql & "' as IsoValuta , "
         vSQLText = vSQLText & vbCrLf & "'" & DataIni & "' as Inizio , "
         vSQLText = vSQLText & vbCrLf & "'" & DataFin & "' as Fine , "
@@ -484,6 +485,8 @@ Partial Module GestioneBilanci
         vSQLText = vSQLText & vbCrLf & "        INNER JOIN  AreaBilOng "
         vSQLText = vSQLText & vbCrLf & "        INNER JOIN AreeBilanci ON AreaBilOng.IdAreaBil = AreeBilanci.IdAreaBil "
         vSQLText = vSQLText & vbCrLf & "           ON  P.IDConto = AreaBilOng.IdConto"
+        ' With Id_Area set the area is not grouped, so an account listed under several areas is joined once.
+        If IsNothing.IsNt(Id_Area) = False Then vSQLText = vSQLText & " AND AreaBilOng.idAutonumber = (SELECT MIN(X.idAutonumber) FROM AreaBilOng X INNER JOIN AreeBilanci Y ON X.IdAreaBil = Y.IdAreaBil WHERE X.IdConto = P.IDConto)"
         vSQLText = vSQLText & vbCrLf & "         LEFT Join GruppiCogeRiclCee ON gruppicoge.IdGruppi = GruppiCogeRiclCee.IdCodice AND"
         vSQLText = vSQLText & vbCrLf & "         GruppiCoge.IDMacro = GruppiCogeRiclCee.IDMacroContiCoge"
         vSQLText = vSQLText & vbCrLf & " WHERE "
@@ -622,10 +625,9 @@ Partial Module GestioneBilanci
         ' Closes the parenthesis opened after "Create view EstrazioneBilancioRpt as".
         vSQLText = vSQLText & vbCrLf & " ) "
 
-        On Error GoTo errGest
-        ' Creates the view. A failure here also resumes silently, leaving no view because the old
-        ' one was already dropped.
-        EseguiSqlComm(vSQLText)
+        On Error GoTo 0
+        ' Creates the view. A failure here reaches the caller, as the old view was already dropped.
+        cn.Execute(vSQLText)
         Exit Sub
 
 errGest:

@@ -72,6 +72,11 @@ Module GestioneDifferenzecambi
             Dim Anno2 As String
             Dim appDaTaInzio As Date
 
+            Anno2 = ""
+            appDaTaFine = Nothing
+            appDaTaInzio = Nothing
+            tasso = 0
+            numtasso = 0
             Anno2 = rrcd30.Fields("Periodo").Value
             ' The rate is read at 31 December of the group's year, and the update covers that
             ' whole calendar year.
@@ -129,7 +134,8 @@ L1:
         Resume Next
     End Sub
     ''' <summary>
-    ''' Same as Applica_InforEuroDCT, but the update is not limited by year, project or office.
+    ''' Same as Applica_InforEuroDCT, but the update is limited by the group's year only, not by
+    ''' project or office.
     ''' </summary>
     Public Sub Applica_InforEuroDifC(ByRef DataInizio As Date, ByRef DataFine As Date, ByRef DataF As Integer, Optional ByRef C_sede As Double = Nothing)
         Dim x As Integer
@@ -177,11 +183,11 @@ L1:
             x = rrcd30.Fields("IdValuta").Value
             ValutaSql = F_ValutaIso(x)
 
-            Dim tasso As Double
-            Dim numtasso As Long
-            Dim appDaTaFine As Date
-            Dim Anno2 As String
-            Dim appDaTaInzio As Date
+            Dim tasso As Double = 0
+            Dim numtasso As Long = 0
+            Dim appDaTaFine As Date = Nothing
+            Dim Anno2 As String = ""
+            Dim appDaTaInzio As Date = Nothing
 
             Anno2 = rrcd30.Fields("Periodo").Value
             appDaTaFine = DateSerial(CInt(Anno2), 12, 31)
@@ -200,10 +206,15 @@ L1:
                 sql += vbCrLf & ", eurodepositiInforEuro=round(importodepositi*10000/ " & numtasso & ", 2)"
                 sql += vbCrLf & " Where "
 
-                ' Only the currency limits the update, so each pass rewrites every row of that
-                ' currency. When a currency appears in several years, the last group read sets the
-                ' stored values.
-                sql += vbCrLf & "   (idValuta =" & x & ")"
+                If (DataF <> 1) Then
+                    sql += vbCrLf & " (datatransazione "
+                Else
+                    sql += vbCrLf & "  (DataFattura "
+                End If
+                sql += vbCrLf & " between  " & StringaData(appDaTaInzio) & " and  " & StringaData(appDaTaFine) & ")"
+                ' This rewrites the rows of the currency in the group's year, in every project
+                ' and office.
+                sql += vbCrLf & " and (idValuta =" & x & ")"
                 cn.Execute(sql)
             End If
             rrcd30.MoveNext()
@@ -273,11 +284,11 @@ L1:
             x = rrcd30.Fields("IdValuta").Value
             ValutaSql = F_ValutaIso(x)
 
-            Dim tasso As Double
-            Dim numtasso As Long
-            Dim appDaTaFine As Date
-            Dim Anno2 As String
-            Dim appDaTaInzio As Date
+            Dim tasso As Double = 0
+            Dim numtasso As Long = 0
+            Dim appDaTaFine As Date = Nothing
+            Dim Anno2 As String = ""
+            Dim appDaTaInzio As Date = Nothing
 
             Anno2 = rrcd30.Fields("Periodo").Value
             appDaTaFine = DateSerial(CInt(Anno2), 12, 31)
@@ -379,11 +390,11 @@ L1:
             Dim ValutaSql As String
             ValutaSql = F_ValutaIso(x)
 
-            Dim tasso As Double
-            Dim numtasso As Long
-            Dim appDaTaFine As Date
-            Dim Anno2 As String
-            Dim appDaTaInzio As Date
+            Dim tasso As Double = 0
+            Dim numtasso As Long = 0
+            Dim appDaTaFine As Date = Nothing
+            Dim Anno2 As String = ""
+            Dim appDaTaInzio As Date = Nothing
 
             Anno2 = rrcd30.Fields("Periodo").Value
             appDaTaFine = DateSerial(CInt(Anno2), 12, 31)
@@ -403,9 +414,16 @@ L1:
                 sql += vbCrLf & ", eurodepositiInforEuro=round(importodepositi *10000/" & numtasso & " , 2)"
                 sql += vbCrLf & " Where "
 
-                ' As in Applica_InforEuroDifC, this rewrites all rows of the currency, so the last
-                ' group read for it sets the values.
-                sql += vbCrLf & " (idValuta =" & x & ")"
+                If (DataF <> 1) Then
+                    sql += vbCrLf & " (datatransazione "
+                Else
+                    sql += vbCrLf & "  (DataFattura "
+                End If
+                sql += vbCrLf & " between  " & StringaData(appDaTaInzio) & " and  " & StringaData(appDaTaFine) & ")"
+
+                ' This rewrites the rows of the currency in the group's year, in every project
+                ' and office.
+                sql += vbCrLf & " and (idValuta =" & x & ")"
 
                 cn.Execute(sql)
             End If

@@ -12,7 +12,7 @@ Partial Class Gestione_budget
 
 			' The "+ 0" forces numeric addition on the converted values before the rate test and
 			' the division.
-			If Not IsNt(CDbl(RateOfExchange.Text) + 0) Then
+			If IsNumeric(RateOfExchange.Text) AndAlso Not IsNt(CDbl(RateOfExchange.Text) + 0) Then
 				Salvataggio("expenses_2_1", CDbl(Budget_2_1.Text) + 0)
 				' Under a set rate the typed amount goes to expenses_2_1 and budget_2_1 gets it
 				' divided by the rate, e.g. 1000 at rate 4 gives 250.
@@ -52,7 +52,7 @@ Partial Class Gestione_budget
 
 			Me.Cursor = System.Windows.Forms.Cursors.AppStarting
 			' Without a rate the text is saved as typed, not converted to a number first.
-			If Not IsNt(CDbl(RateOfExchange.Text) + 0) Then
+			If IsNumeric(RateOfExchange.Text) AndAlso Not IsNt(CDbl(RateOfExchange.Text) + 0) Then
 				Salvataggio("expenses_1_2", CDbl(Budget_1_2.Text) + 0)
 				Salvataggio("budget_1_2", CStr((CDbl(Budget_1_2.Text) + 0) / (CDbl(RateOfExchange.Text) + 0)))
 			Else
@@ -85,7 +85,7 @@ Partial Class Gestione_budget
 
 			Me.Cursor = System.Windows.Forms.Cursors.AppStarting
 
-			If Not IsNt(CDbl(RateOfExchange.Text) + 0) Then
+			If IsNumeric(RateOfExchange.Text) AndAlso Not IsNt(CDbl(RateOfExchange.Text) + 0) Then
 				Salvataggio("expenses_2_2", CDbl(Budget_2_2.Text) + 0)
 				Salvataggio("budget_2_2", CStr((CDbl(Budget_2_2.Text) + 0) / (CDbl(RateOfExchange.Text) + 0)))
 			Else
@@ -115,7 +115,7 @@ Partial Class Gestione_budget
 		If IsNumeric(Budget_1_3.Text) Then
 
 			Me.Cursor = System.Windows.Forms.Cursors.AppStarting
-			If Not IsNt(CDbl(RateOfExchange.Text) + 0) Then
+			If IsNumeric(RateOfExchange.Text) AndAlso Not IsNt(CDbl(RateOfExchange.Text) + 0) Then
 				Salvataggio("expenses_1_3", CDbl(Budget_1_3.Text) + 0)
 				Salvataggio("budget_1_3", CStr((CDbl(Budget_1_3.Text) + 0) / (CDbl(RateOfExchange.Text) + 0)))
 			Else
@@ -144,7 +144,7 @@ Partial Class Gestione_budget
 		If IsNumeric(Budget_2_3.Text) Then
 
 			Me.Cursor = System.Windows.Forms.Cursors.AppStarting
-			If Not IsNt(CDbl(RateOfExchange.Text) + 0) Then
+			If IsNumeric(RateOfExchange.Text) AndAlso Not IsNt(CDbl(RateOfExchange.Text) + 0) Then
 				Salvataggio("expenses_2_3", CDbl(Budget_2_3.Text) + 0)
 				Salvataggio("budget_2_3", CStr((CDbl(Budget_2_3.Text) + 0) / (CDbl(RateOfExchange.Text) + 0)))
 			Else
@@ -173,7 +173,7 @@ Partial Class Gestione_budget
 		If IsNumeric(Budget_1_4.Text) Then
 
 			Me.Cursor = System.Windows.Forms.Cursors.AppStarting
-			If Not IsNt(CDbl(RateOfExchange.Text) + 0) Then
+			If IsNumeric(RateOfExchange.Text) AndAlso Not IsNt(CDbl(RateOfExchange.Text) + 0) Then
 				Salvataggio("expenses_1_4", CDbl(Budget_1_4.Text) + 0)
 				Salvataggio("budget_1_4", CStr((CDbl(Budget_1_4.Text) + 0) / (CDbl(RateOfExchange.Text) + 0)))
 			Else
@@ -203,7 +203,7 @@ Partial Class Gestione_budget
 		If IsNumeric(Budget_2_4.Text) Then
 
 			Me.Cursor = System.Windows.Forms.Cursors.AppStarting
-			If Not IsNt(CDbl(RateOfExchange.Text) + 0) Then
+			If IsNumeric(RateOfExchange.Text) AndAlso Not IsNt(CDbl(RateOfExchange.Text) + 0) Then
 				Salvataggio("expenses_2_4", CDbl(Budget_2_4.Text) + 0)
 				Salvataggio("budget_2_4", CStr((CDbl(Budget_2_4.Text) + 0) / (CDbl(RateOfExchange.Text) + 0)))
 			Else
@@ -233,7 +233,7 @@ Partial Class Gestione_budget
 		If IsNumeric(Budget_1_5.Text) Then
 
 			Me.Cursor = System.Windows.Forms.Cursors.AppStarting
-			If Not IsNt(CDbl(RateOfExchange.Text) + 0) Then
+			If IsNumeric(RateOfExchange.Text) AndAlso Not IsNt(CDbl(RateOfExchange.Text) + 0) Then
 				Salvataggio("expenses_1_5", CDbl(Budget_1_5.Text) + 0)
 				Salvataggio("budget_1_5", CStr((CDbl(Budget_1_5.Text) + 0) / (CDbl(RateOfExchange.Text) + 0)))
 			Else
@@ -273,7 +273,7 @@ Partial Class Gestione_budget
 		If IsNumeric(Budget_1_6.Text) Then
 
 			Me.Cursor = System.Windows.Forms.Cursors.AppStarting
-			If Not IsNt(CDbl(RateOfExchange.Text) + 0) Then
+			If IsNumeric(RateOfExchange.Text) AndAlso Not IsNt(CDbl(RateOfExchange.Text) + 0) Then
 				Salvataggio("expenses_1_6", CDbl(Budget_1_6.Text) + 0)
 				Salvataggio("budget_1_6", CStr((CDbl(Budget_1_6.Text) + 0) / (CDbl(RateOfExchange.Text) + 0)))
 			Else
@@ -302,14 +302,14 @@ Partial Class Gestione_budget
 		If IsNumeric(Budget_2_6.Text) Then
 
 			Me.Cursor = System.Windows.Forms.Cursors.AppStarting
-			If Not IsNt(CDbl(RateOfExchange.Text) + 0) Then
+			If IsNumeric(RateOfExchange.Text) AndAlso Not IsNt(CDbl(RateOfExchange.Text) + 0) Then
 				Salvataggio("expenses_2_6", CDbl(Budget_2_6.Text) + 0)
 				Salvataggio("budget_2_6", CStr((CDbl(Budget_2_6.Text) + 0) / (CDbl(RateOfExchange.Text) + 0)))
 			Else
 				Salvataggio("budget_2_6", CDbl(Budget_2_6.Text) + 0)
 			End If
-			' Runs after both branches, so budget_2_6 ends up holding the text as typed.
-			Salvataggio("budget_2_6", Budget_2_6.Text)
+			' Reformatted after both branches, once the value has been saved.
+			Budget_2_6.Text = FormatNumber(Budget_2_6.Text, 2)
 
 			Calcola_totali()
 
@@ -338,7 +338,7 @@ Partial Class Gestione_budget
 		If IsNumeric(BudgetApproved.Text) Then
 
 			Me.Cursor = System.Windows.Forms.Cursors.AppStarting
-			If Not IsNt(CDbl(RateOfExchange.Text) + 0) Then
+			If IsNumeric(RateOfExchange.Text) AndAlso Not IsNt(CDbl(RateOfExchange.Text) + 0) Then
 				Salvataggio("BudgetProposal", CDbl(BudgetApproved.Text) + 0)
 				' BudgetProposal keeps the typed amount, while budgetapproved gets it divided by
 				' the rate and rounded to two decimals, e.g. 1000 at rate 3 gives 333,33.
@@ -368,17 +368,16 @@ Partial Class Gestione_budget
 			Exit Sub
 		End If
 
-		' The lookup runs only in the Else branch, that is when Id.Text converts to False.
-		If Id.Text Then
+		' The lookup runs only in the Else branch, that is when Id.Text is not empty.
+		If Id.Text = "" Then
 		Else
 			Bilancio.Visible = True
 			Label20.Visible = True
-			' Val keeps only the leading numeric part of Id.Text, so "12abc" queries idconto 12
-			' and empty text queries 0.
-			TblInput = "Select * from bilancioriassuntodettagliato where idconto = " & Val(Id.Text)
+			' Id.Text is the TmpRevision row id; the balance is the one of the row's account.
+			TblInput = "Select * from bilancioriassuntodettagliato where idconto = " & C_Conto
 			rrcd0.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-			' Only the first row's parzialeeuroConto is shown; with no rows Bilancio keeps its
-			' previous text.
+			' Only the first row's parzialeeuroConto is shown; with no rows it shows 0,00.
+			Bilancio.Text = "0,00"
 			If rrcd0.EOF = False Then
 				rrcd0.MoveFirst()
 				Bilancio.Text = rrcd0.Fields("parzialeeuroConto").Value
