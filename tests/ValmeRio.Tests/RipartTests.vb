@@ -128,4 +128,26 @@ Public Class RipartTests
         Assert.Contains(CStr(Azienda.Chiama("ModuleTraduzioni", "S_WrongDate")), messaggi)
         Assert.Equal(prima, Azienda.Sql(Ditta.Db, "select count(*) from partitadoppia").Rows(0)(0))
     End Sub
+
+    ''' <summary>A purchase with a first payment of 50 but no account to pay it from: the save warns
+    ''' and posts nothing (it warned, then posted the purchase all the same).</summary>
+    <Fact>
+    Public Sub UnPagamentoSenzaContoNonRegistraLAcquisto()
+        Dim prima = Azienda.Sql(Ditta.Db, "select count(*) from partitadoppia").Rows(0)(0)
+        Dim f = Acquisto("18/03/2024")
+        Controllo(f, "Acconti").Text = "50"
+        Dim messaggi = Clic(f, "Command2")
+        Assert.Contains(CStr(Azienda.Chiama("ModuleTraduzioni", "S_MancaConto")), messaggi)
+        Assert.Equal(prima, Azienda.Sql(Ditta.Db, "select count(*) from partitadoppia").Rows(0)(0))
+    End Sub
+
+    ''' <summary>The user empties the extra deposit and confirms the first payment with Enter: the
+    ''' net total is worked out, 120,00 (the empty box stopped it with an error).</summary>
+    <Fact>
+    Public Sub IlNettoSiCalcolaConLAccontoAggiuntivoVuoto()
+        Dim f = Acquisto("18/03/2024")
+        Controllo(f, "Acconti2").Text = ""
+        Azienda.ModaliChiuse(Sub() Azienda.Evento(Controllo(f, "Acconti"), "OnKeyPress", New KeyPressEventArgs(ChrW(13))))
+        Assert.Equal("120,00", Controllo(f, "EmolumentoNetto").Text)
+    End Sub
 End Class

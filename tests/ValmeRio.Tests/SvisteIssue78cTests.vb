@@ -1,12 +1,10 @@
-Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 78 in the purchases form (GestioneAcquisti_14), the exchange differences by the
-''' exchange office's rates (Applica_UICDifC) and the agency balance's view
-''' (StampaBilancioPdCAgenzia): a first payment with no counterpart account was posted all the
-''' same, an emptied extra deposit stopped the net total, every year of a currency took the last
-''' year's rate, and with an area chosen an account listed under two areas was summed twice.
+''' Slips of issue 78 in the exchange differences by the exchange office's rates (Applica_UICDifC)
+''' and the agency balance's view (StampaBilancioPdCAgenzia): every year of a currency took the
+''' last year's rate, and with an area chosen an account listed under two areas was summed twice.
+''' The purchases form's slips of issue 78 are tested in RipartTests.
 ''' </summary>
 Public Class SvisteIssue78cTests
     Inherits Contabilita
@@ -14,51 +12,6 @@ Public Class SvisteIssue78cTests
 
     Public Sub New(ditta As Azienda)
         MyBase.New(ditta)
-        Dim db = ditta.Db
-        If Azienda.Sql(db, "select * from contatti where IdContatto = 700").Rows.Count = 0 Then
-            Azienda.Sql(db, "insert into gruppicoge (IDGruppo, IdGruppi, Gruppi, category, IDMacro) values (60, 'B.7', @p0, 'C', 1)", "Servizi")
-            Azienda.Sql(db, "insert into conti (IdConto, NomeConto, ContoReport, IdChiave, IdProgetto, IdGruppoCoge, idgruppi, IdMastro, IDTipoConto) values (300, @p0, 'D.7.1', 'D.7.1', 10000001, 52, 'D.07', 2, 1)", "Fornitori")
-            Azienda.Sql(db, "insert into conti (IdConto, NomeConto, ContoReport, IdChiave, IdProgetto, IdGruppoCoge, idgruppi, IdMastro, IDTipoConto) values (400, @p0, 'B.7.1', 'B.7.1', 10000001, 60, 'B.7', 1, 1)", "Cancelleria")
-            Azienda.Sql(db, "insert into tipoanagrafica (IdTipoAnagrafica, TipoAnagrafe, IDConto, idconto1) values (2, @p0, 300, 300)", "Fornitori")
-            Azienda.Sql(db, "insert into contatti (IdContatto, NomeSocietà, IdTipoAnagrafica) values (700, @p0, 2)", "Cartoleria Rossi")
-        End If
-    End Sub
-
-    ''' <summary>Fills the purchases form as a user buying stationery in euro for the NGO does.</summary>
-    Private Shared Function Acquisto(data As String) As Form
-        Azienda.ModaliChiuse(Sub() Azienda.Chiama("TreatForms", "LoadForm", "GestioneAcquisti", True))
-        Dim f = Azienda.Maschera("GestioneAcquisti_14")
-        Scegli(f, "DataCombo1", 700)
-        Scegli(f, "DCProgetto", 10000001)
-        Scegli(f, "DCBItemBLine", 400)
-        Scegli(f, "DataCombo4", 1001)
-        Controllo(f, "DataAcquisti").Text = data
-        Controllo(f, "DataReport").Text = data
-        Controllo(f, "Eurodepositi").Text = "120"
-        Controllo(f, "CampoDes").Text = "Carta e penne"
-        Return f
-    End Function
-
-    ''' <summary>A purchase with a first payment of 50 but no account to pay it from: the save warns
-    ''' and posts nothing (it warned, then posted the purchase all the same).</summary>
-    <Fact>
-    Public Sub UnPagamentoSenzaContoNonRegistraLAcquisto()
-        Dim prima = Azienda.Sql(Ditta.Db, "select count(*) from partitadoppia").Rows(0)(0)
-        Dim f = Acquisto("18/03/2024")
-        Controllo(f, "Acconti").Text = "50"
-        Dim messaggi = Clic(f, "Command2")
-        Assert.Contains(CStr(Azienda.Chiama("ModuleTraduzioni", "S_MancaConto")), messaggi)
-        Assert.Equal(prima, Azienda.Sql(Ditta.Db, "select count(*) from partitadoppia").Rows(0)(0))
-    End Sub
-
-    ''' <summary>The user empties the extra deposit and confirms the first payment with Enter: the
-    ''' net total is worked out, 120,00 (the empty box stopped it with an error).</summary>
-    <Fact>
-    Public Sub IlNettoSiCalcolaConLAccontoAggiuntivoVuoto()
-        Dim f = Acquisto("18/03/2024")
-        Controllo(f, "Acconti2").Text = ""
-        Azienda.ModaliChiuse(Sub() Azienda.Evento(Controllo(f, "Acconti"), "OnKeyPress", New KeyPressEventArgs(ChrW(13))))
-        Assert.Equal("120,00", Controllo(f, "EmolumentoNetto").Text)
     End Sub
 
     ''' <summary>KES lines of 2023 and 2024 revalued with the exchange office's rates (100 from
