@@ -116,7 +116,6 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
             ' The total is recalculated before the subtraction below, so the employer share uses
             ' the fresh total.
             Calcola_Inail_Totale()
-            Totale_busta()
             If IsNt(TotaleInail.Text) Then TotaleInail.Text = "0,00"
             If IsNt(ImponibileInail.Text) Then ImponibileInail.Text = "0,00"
             If IsNt(InailDipendente.Text) Then InailDipendente.Text = "0,00"
@@ -125,6 +124,7 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
             ' Strict Off. Blanks are set to 0,00 first so the subtraction has a number on both
             ' sides.
             InailDatore.Text = Math.Round((TotaleInail.Text + 0) - (InailDipendente.Text + 0), 2)
+            Totale_busta()
             InailDatore.Focus()
         End If
     End Sub
@@ -166,6 +166,7 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
         ' The whole table is read with no filter, so every line is recomputed against the gross
         ' now on screen. The keyset cursor with a pessimistic lock lets Update write each row back
         ' as the loop moves.
+        On Error GoTo ChiudiRecordset
         rrcd0.Open(sql, ConnessioneLocale, ADODB.CursorTypeEnum.adOpenKeyset,
           ADODB.LockTypeEnum.adLockPessimistic)
 
@@ -189,6 +190,14 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
         ' from Ridimensiona_dettaglio are passed over.
         On Error Resume Next
         Call Ridimensiona_dettaglio()
+        Exit Sub
+ChiudiRecordset:
+        Dim ErroreRecordset As Exception = Err.GetException()
+        If rrcd0.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            If rrcd0.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd0.CancelUpdate()
+            rrcd0.Close()
+        End If
+        Throw ErroreRecordset
     End Sub
     Private Sub AltriFondiDipendente_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles AltriFondiDipendente.KeyPress
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
@@ -245,6 +254,7 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
         End With
         ConnessioneLocale = S_C_sql
         sql = "Select * from " & Tabella_Buste
+        On Error GoTo ChiudiRecordset
         rrcd0.Open(sql, ConnessioneLocale, ADODB.CursorTypeEnum.adOpenKeyset,
          ADODB.LockTypeEnum.adLockPessimistic)
 
@@ -268,6 +278,14 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
         ' before this still raises.
         On Error Resume Next
         Call Ridimensiona_dettaglio()
+        Exit Sub
+ChiudiRecordset:
+        Dim ErroreRecordset As Exception = Err.GetException()
+        If rrcd0.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            If rrcd0.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd0.CancelUpdate()
+            rrcd0.Close()
+        End If
+        Throw ErroreRecordset
     End Sub
     Private Sub InpsDipendente_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles InpsDipendente.KeyPress
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
