@@ -153,6 +153,7 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
             Else
                 ImpIrpef0.Text = "0,00"
             End If
+            On Error GoTo 0
             ' Saves the line with the formatted amount first. Totals are then recalculated from
             ' all eight amount boxes before focus moves to the next account.
             SalvataggioIrpefTemp(0)
