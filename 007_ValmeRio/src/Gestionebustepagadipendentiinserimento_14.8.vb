@@ -163,7 +163,7 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
                 QuotaInps.Text = 1
             End If
 
-            If Not IsNt(QuotaInail.Text) Then
+            If IsNumeric(QuotaInail.Text) Then
                 ImportoConVirgola = QuotaInail.Text
                 ControllaVirgola(ImportoConVirgola)
                 QuotaInail.Text = FormatNumber(ImportoConVirgola, 4)
@@ -365,6 +365,7 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
             If IsNt(QuotaInps.Text) Then
                 QuotaInps.Text = 1
             End If
+            If Not IsNumeric(QuotaInps.Text) Then QuotaInps.Text = 1
             ImportoConVirgola = QuotaInps.Text
             ControllaVirgola(ImportoConVirgola)
 
