@@ -194,7 +194,7 @@ ERR_LABEL:
         End If
 
         Do Until rsC_Ricerca.EOF = True
-            TassoCalcolato = rsC_Ricerca.Fields("Tasso").Value
+            If IsDBNull(rsC_Ricerca.Fields("Tasso").Value) Then TassoCalcolato = 1 Else TassoCalcolato = rsC_Ricerca.Fields("Tasso").Value
             ' A null rate becomes 1, so amounts are copied unchanged.
             If IsNt(TassoCalcolato) Then TassoCalcolato = 1
             ' Amounts are multiplied by this inverse. Tasso 1.25 gives 0.8, so 100.00 becomes
@@ -397,7 +397,7 @@ ERR_LABEL:
         If Check2 = True Then
             sql = sql + vbNewLine & " datafattura "
         Else
-            If Option5 = 1 Then
+            If Option5 = True Then
                 sql = sql + vbNewLine & " datatransazione "
             Else
                 sql = sql + vbNewLine & " DataReport "
