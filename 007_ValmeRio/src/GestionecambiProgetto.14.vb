@@ -154,7 +154,7 @@ L1:
 
     End Sub
     ''' <summary>
-    ''' There is no error handler before the loop, so a failure while building or opening the query
+    ''' There is no error handler while building or opening the query, so a failure there
     ''' reaches the caller.
     ''' </summary>
     Public Sub ConvertUic(ByRef DataInizio As Date, ByRef DataFine As Date, ByRef Check2 As Boolean, ByRef Option5 As Boolean, ByRef C_Progetto As Double, ByRef C_Valuta As Double)
@@ -215,6 +215,7 @@ L1:
         ' Each currency's periods are applied one after another in start-date order.
         sql = sql & vbCrLf & " ORDER BY CambiUic.IsoValuta, CambiUic.Inizio"
         rrcd20.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+        On Error GoTo L1
         If rrcd20.EOF = False Then
             rrcd20.MoveLast()
             P = rrcd20.RecordCount
@@ -264,6 +265,8 @@ L0:
         Close_rrcd()
 
         Exit Sub
+L1:
+        MsgBox(Err.Description)
         Resume L0
 L2:
         MsgBox(Err.Description)
