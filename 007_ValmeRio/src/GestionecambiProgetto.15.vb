@@ -247,11 +247,11 @@ Partial Module GestionecambiProgetto
 
         Exit Sub
 
-' Resume Next continues with the statement after the one that failed. A failed delete therefore
-' still lets the insert run.
+' After a failed statement the message is shown and the routine ends, so a failed delete
+' does not let the insert run.
 ERR_Gestion_cambiDati:
         MsgBox(Err.Description)
-        Resume Next
+        Exit Sub
 
     End Sub
 
@@ -262,7 +262,7 @@ ERR_Gestion_cambiDati:
     ''' </summary>
     Public Sub AggiornaNumFifo(ByRef DataInizio As Date, ByRef DataFine As Date, ByRef Check2 As Boolean, ByRef Option5 As Boolean _
                             , ByRef C_Progetto As Double, ByRef C_Valuta As Double)
-        On Error Resume Next
+        On Error GoTo ERR_AggiornaNumFifo
 
         Dim RR As New ADODB.Recordset
 
@@ -277,13 +277,18 @@ ERR_Gestion_cambiDati:
         RR.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         Do While Not RR.EOF
             NumFifo = NumFifo + 1
-            ' The update filters only on numerotransazione. Every FIFO row with that number gets
-            ' the value, whatever its project.
-            sql = "update partitadoppiafifo set numerotransazionetemp = " & NumFifo & " where numerotransazione = " & RR!numerotransazione
+            ' The update filters on numerotransazione and project. Every FIFO row of this project
+            ' with that number gets the value.
+            sql = "update partitadoppiafifo set numerotransazionetemp = " & NumFifo & " where numerotransazione = " & RR!numerotransazione & " and idprogettorendiconto=" & C_Progetto
             cn.Execute(sql)
             RR.MoveNext()
         Loop
         RR.Close()
+        Exit Sub
+
+' CalcolaCambiFiFo calls this under On Error Resume Next, so the error is shown here.
+ERR_AggiornaNumFifo:
+        MsgBox(Err.Description)
     End Sub
 
 End Module
