@@ -228,7 +228,7 @@ Partial Module GestionecambiProgetto
                 If rrcd0.EOF Then Stringa = .Fields("idorigine").Value
                 rrcd0.Fields("Darerendiconto").Value = .Fields("Darerendiconto").Value
                 rrcd0.Fields("AvereRendiconto").Value = .Fields("AvereRendiconto").Value
-                rrcd0.Fields("TassoCambio").Value = Math.Round(rrcd0.Fields("TassoCambio").Value, 6)
+                rrcd0.Fields("TassoCambio").Value = Math.Round(.Fields("Tassocambio").Value, 6)
                 rrcd0.Fields("IsoValuta").Value = ValutaIdeale.F_ValutaIso(C_ValutaRic)
                 rrcd0.Update()
                 rrcd0.Close()
@@ -411,6 +411,8 @@ Partial Module GestionecambiProgetto
         ' Starting empty makes the first row print an account heading, unless its account name is
         ' empty.
         ContoPrecedente = ""
+        Lt = 0
+        U = ""
         Do While rrcd1.EOF = False
             ' A new heading row is written whenever the account name changes from the previous
             ' row.
@@ -426,8 +428,6 @@ Partial Module GestionecambiProgetto
             MyXl.Application.Cells(Rig, Col).Select()
             MyXl.Application.Cells(Rig, Col).Font.Bold = True
             MyXl.Application.Cells(Rig, Col).Value = rrcd1.Fields("data").Value
-            Lt = 0
-            U = ""
             If Not Lt = rrcd1.Fields("numerotransazione").Value Or Not U = rrcd1.Fields("città").Value Then
                 Lt = rrcd1.Fields("numerotransazione").Value
                 U = rrcd1.Fields("città").Value
@@ -448,6 +448,7 @@ Partial Module GestionecambiProgetto
                 Col += 1
 
             Else
+                Col += 1
                 Col += 1
                 Col += 1
                 Col += 1
