@@ -508,7 +508,9 @@ Partial Module GestionecambiProgetto
                 .Fields("fatto").Value = True
                 .Update()
                 .MoveNext()
-                ' Every path below closes rrcd1, so the next receipt can open it again.
+                ' Every path below closes rrcd1 or finds it not opened, so the next receipt can
+                ' open it again.
+                If rrcd1.State = 0 Then Continue Do
                 If rrcd1.EOF Then
                     rrcd1.Close()
                     Continue Do
@@ -566,18 +568,41 @@ Partial Module GestionecambiProgetto
                 .MoveFirst()
             End If
             Do Until .EOF = True
+                Dim SommaPrelievi As Double, EuroRestanti As Double, EuroRiga As Double, NumRighe As Integer
                 sql = "select * from " & NomeContabilità & " where IdOrigine = " & .Fields("idorigine").Value
+                sql = sql & " and importoprelievi > 0 and (SezIva =0 or SezIva is null)"
                 rrcd0.Open(sql, cn, 1, 2)
                 If rrcd0.EOF Then
                     Stringa = .Fields("idorigine").Value
                 End If
-                ' Only the first ledger row returned for this IdOrigine is written.
-                rrcd0.Fields("europrelievi").Value = .Fields("europrelievi").Value
-                rrcd0.Fields("AvereRendiconto").Value = .Fields("europrelievi").Value
-                ' Rate in currency per euro to six decimals. Example: 500 over 450.00 gives
-                ' 1.111111.
-                rrcd0.Fields("TassoCambio").Value = Math.Round(rrcd0.Fields("importoprelievi").Value / rrcd0.Fields("europrelievi").Value, 6)
-                rrcd0.Update()
+                ' The euro total is shared over the withdrawal rows of this IdOrigine in
+                ' proportion to their amounts; the last row takes what rounding leaves.
+                SommaPrelievi = 0
+                NumRighe = 0
+                Do Until rrcd0.EOF
+                    SommaPrelievi = SommaPrelievi + rrcd0.Fields("importoprelievi").Value
+                    NumRighe = NumRighe + 1
+                    rrcd0.MoveNext()
+                Loop
+                If NumRighe > 0 Then rrcd0.MoveFirst()
+                EuroRestanti = .Fields("europrelievi").Value
+                Do Until rrcd0.EOF
+                    NumRighe = NumRighe - 1
+                    If NumRighe = 0 Then
+                        EuroRiga = Math.Round(EuroRestanti, 2)
+                    Else
+                        EuroRiga = Math.Round(EuroRestanti * rrcd0.Fields("importoprelievi").Value / SommaPrelievi, 2)
+                    End If
+                    SommaPrelievi = SommaPrelievi - rrcd0.Fields("importoprelievi").Value
+                    EuroRestanti = EuroRestanti - EuroRiga
+                    rrcd0.Fields("europrelievi").Value = EuroRiga
+                    rrcd0.Fields("AvereRendiconto").Value = EuroRiga
+                    ' Rate in currency per euro to six decimals. Example: 500 over 450.00 gives
+                    ' 1.111111.
+                    If EuroRiga <> 0 Then rrcd0.Fields("TassoCambio").Value = Math.Round(rrcd0.Fields("importoprelievi").Value / EuroRiga, 6)
+                    rrcd0.Update()
+                    rrcd0.MoveNext()
+                Loop
                 rrcd0.Close()
                 If PP + P > 100 Then PP = P
                 PP = PP + P
@@ -597,11 +622,23 @@ Partial Module GestionecambiProgetto
 
 
         Exit Sub
-' Any error shows its text, and Resume Next continues with the following statement. Work already
+' Any error shows its text, closes the recordsets still open and leaves the sub. Work already
 ' executed stays written.
 L3:     MsgBox(Err.Description)
-        Resume Next
+        ChiudiRecordset(rrcd0)
+        ChiudiRecordset(rrcd1)
+        ChiudiRecordset(rrcd2)
+        ChiudiRecordset(rrcd3)
+        ChiudiRecordset(RcdClone)
+        Exit Sub
 
+    End Sub
+
+    Private Sub ChiudiRecordset(ByVal R As Object)
+        On Error Resume Next
+        If R.State = 0 Then Exit Sub
+        If R.EditMode <> 0 Then R.CancelUpdate()
+        R.Close()
     End Sub
 
 
