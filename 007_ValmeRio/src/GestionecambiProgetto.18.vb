@@ -240,20 +240,20 @@ ByRef Def As Boolean)
                 rrcd1.Fields("IsoValuta").Value = ValutaIdeale.F_ValutaIso(C_Valuta)
                 If rrcd1.Fields("importodepositi").Value > 0 Then
                     ' The receipt's full euro amount is used when the line is definito or its
-                    ' amount equals the receipt total. Otherwise the euro amount is divided by the
+                    ' amount equals the receipt total. Otherwise the foreign amount is divided by the
                     ' rate and rounded to cents, so 500 at 1.1 gives 454.55.
                     If rrcd1.Fields("definito").Value Or rrcd1.Fields("importodepositi").Value = rs("Entrate").Value Then
                         rrcd1.Fields("Darerendiconto").Value = rs("entrateeuro").Value
                     Else
 
-                        rrcd1.Fields("Darerendiconto").Value = Math.Round(rrcd1.Fields("eurodepositi").Value / rs("Tasso").Value, 2)
+                        rrcd1.Fields("Darerendiconto").Value = Math.Round(rrcd1.Fields("importodepositi").Value / rs("Tasso").Value, 2)
                     End If
                 ElseIf rrcd1.Fields("importoprelievi").Value > 0 Then
                     If rrcd1.Fields("definito").Value Or rrcd1.Fields("importoprelievi").Value = rs("Entrate").Value Then
                         rrcd1.Fields("AvereRendiconto").Value = rs("entrateeuro").Value
                     Else
 
-                        rrcd1.Fields("AvereRendiconto").Value = Math.Round(rrcd1.Fields("eurodepositi").Value / rs("Tasso").Value, 2)
+                        rrcd1.Fields("AvereRendiconto").Value = Math.Round(rrcd1.Fields("importoprelievi").Value / rs("Tasso").Value, 2)
                     End If
                 End If
                 ' The rate is written even on lines where neither amount is positive.
@@ -262,7 +262,7 @@ ByRef Def As Boolean)
             Loop
             Cn_rrcd1Update(rrcd1)
             rrcd1.Close()
-            PP = 0
+            PP = PP + P
             If PP > 10000 Then PP = P
             If IsLd("Gestione_BudgetTabUn") Then
             ElseIf IsLd("Gestione_BudgetReportAndSAL") Then
