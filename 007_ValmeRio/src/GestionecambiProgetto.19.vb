@@ -106,14 +106,12 @@ Partial Module GestionecambiProgetto
 
                 Do While rrcd2.EOF = False
 
-                    ' Rows with a euro withdrawal are measured by europrelievi and all others by
-                    ' eurodepositi. In both branches the row's euro amount is taken off
-                    ' ResiduoEuro.
+                    ' Rows with a euro withdrawal hold none of the balance and are skipped. All
+                    ' others are measured by eurodepositi, which is taken off ResiduoEuro.
                     If rrcd2.Fields("europrelievi").Value > 0 Then
 
-                        ' Once the residual is spent no more rows are written, but the jump keeps
-                        ' scanning the remaining rows so the progress bar still advances.
-                        If ResiduoEuro <= 0 Then
+                        ' Skipped rows are still scanned so the progress bar still advances.
+                        If ResiduoEuro <= 0 Or rrcd2.Fields("europrelievi").Value > 0 Then
 
                             GoTo eco
                         End If
@@ -302,12 +300,16 @@ eco:
         rrcd1.Close()
 
         Exit Sub
-' Every error shows its message, and Resume Next continues at the statement after the failing one
-' instead of leaving the sub.
+' Every error shows its message, closes the recordsets that are still open and leaves the sub.
 Err_:
         MsgBox(Err.Description)
 
-        Resume Next
+        If rrcd2.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd2.Close()
+        If rrcd0.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd0.Close()
+        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
 
     End Sub
 
