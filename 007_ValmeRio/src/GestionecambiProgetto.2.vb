@@ -73,8 +73,8 @@ Partial Module GestionecambiProgetto
         sql = sql & vbCrLf & " ) "
         sql = sql & vbCrLf & " ) "
 
-        ' From here any runtime error jumps to Errori, which resumes at the following statement,
-        ' so the routine carries on writing rows after a failed query, read or division.
+        ' From here any runtime error jumps to Errori, which closes the open recordsets and passes
+        ' the error on to the caller, so no further rows or rates are written.
         On Error GoTo Errori
         rrcd3.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         ' Both totals restart from zero on every call. Without GROUP BY the aggregate returns one
@@ -223,11 +223,11 @@ Partial Module GestionecambiProgetto
 
         rrcd3.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
-        If Not IsNt(rrcd3.Fields("saldoValuta").Value) Then
+        If Not rrcd3.EOF AndAlso Not IsNt(rrcd3.Fields("saldoValuta").Value) Then
             grossbirr = grossbirr + rrcd3.Fields("saldoValuta").Value
         End If
 
-        If Not IsNt(rrcd3.Fields("saldoeuro").Value) Then
+        If Not rrcd3.EOF AndAlso Not IsNt(rrcd3.Fields("saldoeuro").Value) Then
             netTransferred = netTransferred + rrcd3.Fields("saldoeuro").Value
         End If
 
@@ -302,7 +302,7 @@ Partial Module GestionecambiProgetto
 
         numprog = 6
         MyXl.Application.Cells(Rig, numprog).Font.Bold = True
-        If Not IsNt(rrcd3.Fields("saldoeuro").Value) Then
+        If Not rrcd3.EOF AndAlso Not IsNt(rrcd3.Fields("saldoeuro").Value) Then
             MyXl.Application.Cells(Rig, numprog).Value = Math.Round(rrcd3.Fields("saldoValuta").Value / rrcd3.Fields("saldoeuro").Value, 5)
         End If
 
@@ -510,9 +510,14 @@ Partial Module GestionecambiProgetto
 Fine:
         Exit Sub
 
-' Resume Next returns to the statement after the one that failed.
+' The open recordsets are closed and the error is passed on to the caller.
 Errori:
-        Resume Next
+        If (rrcd3.State And ObjectStateEnum.adStateOpen) <> 0 Then rrcd3.Close()
+        If (rrcd20.State And ObjectStateEnum.adStateOpen) <> 0 Then
+            If rrcd20.EditMode <> EditModeEnum.adEditNone Then rrcd20.CancelUpdate()
+            rrcd20.Close()
+        End If
+        Err.Raise(Err.Number, Err.Source, Err.Description)
     End Sub
 
     ''' <summary>
