@@ -96,7 +96,10 @@ Partial Module GestionecambiProgetto
                 End If
             End If
             RcdClone.Close()
-            If IsNt(Proporzione) Then GoTo L1
+            If Proporzione = 0 Then
+                rrcd2.Close()
+                GoTo L3
+            End If
 
             ' The ledger query is built from rrcd2 before rrcd2 is reopened on it below.
             sql = "Select * from " & NomeContabilità
