@@ -206,6 +206,10 @@ Partial Module GestionecambiProgetto
                 ' plus the remainder equals the original amount exactly.
                 rrcd2.Fields("importodepositi").Value = rrcd2.Fields("importodepositi").Value - Math.Round(rrcd2.Fields("importodepositi").Value * Proporzione, 2)
                 rrcd2.Fields("importoprelievi").Value = rrcd2.Fields("importoprelievi").Value - Math.Round(rrcd2.Fields("importoprelievi").Value * Proporzione, 2)
+                rrcd2.Fields("eurodepositi").Value = rrcd2.Fields("eurodepositi").Value - Math.Round(rrcd2.Fields("eurodepositi").Value * Proporzione, 2)
+                rrcd2.Fields("europrelievi").Value = rrcd2.Fields("europrelievi").Value - Math.Round(rrcd2.Fields("europrelievi").Value * Proporzione, 2)
+                rrcd2.Fields("Darerendiconto").Value = rrcd2.Fields("Darerendiconto").Value - Math.Round(rrcd2.Fields("Darerendiconto").Value * Proporzione, 2)
+                rrcd2.Fields("AvereRendiconto").Value = rrcd2.Fields("AvereRendiconto").Value - Math.Round(rrcd2.Fields("AvereRendiconto").Value * Proporzione, 2)
 
                 rrcd2.Update()
 
