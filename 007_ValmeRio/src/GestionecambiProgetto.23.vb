@@ -4,9 +4,9 @@ Partial Module GestionecambiProgetto
 
 
     ''' <summary>
-    ''' Matches each foreign-currency withdrawal, oldest first, against later deposits of the same
-    ''' currency, then recomputes every row's leftover balance and exchange rate. Every error shows
-    ''' a message and execution resumes at the next statement.
+    ''' Matches each foreign-currency withdrawal, oldest first, against earlier deposits of the same
+    ''' currency, then recomputes every row's leftover balance and exchange rate. Any error shows
+    ''' a message and ends the run without recomputing the balances.
     ''' </summary>
     Private Sub CambiValutaFiFo(ByRef DataInizio As Date, ByRef DataFine As Date, ByRef Check2 As Boolean, ByRef Option5 As Boolean, ByRef C_Progetto As Double, ByRef C_ValutaDest As Double)
 
@@ -66,9 +66,9 @@ Partial Module GestionecambiProgetto
 
             sql = sql & vbCrLf & " and entrate - uscite > 0 "
 
-            ' Candidates have the same currency and an unused balance, and are dated strictly
-            ' after the current withdrawal. They are consumed oldest first.
-            sql = sql & vbCrLf & " and data > " & StringaData(RsDepositiUscite.Fields("data").Value)
+            ' Candidates have the same currency and an unused balance, and are dated on or
+            ' before the current withdrawal. They are consumed oldest first.
+            sql = sql & vbCrLf & " and data <= " & StringaData(RsDepositiUscite.Fields("data").Value)
 
             sql = sql & vbCrLf & " order by data"
 
@@ -194,7 +194,10 @@ ChiudiTutto:
 
 
         MsgBox(Err.Description)
-        Resume Next
+        ' A failed Update leaves rrcd2's edit pending, and Close_rrcd cannot close it then.
+        ChiudiRecordset(rrcd2)
+        Close_rrcd()
+        Exit Sub
 
 
 
