@@ -27,7 +27,7 @@ Partial Module GestionecambiProgetto
         ' go through cn.
         cnc.Open(ConnServer & "Database=" & Nome_Db)
 
-        On Error Resume Next
+        On Error GoTo ErroreArrotondamento
 
         ' A row with a positive foreign amount but a zero euro amount gets one cent, unless its
         ' other euro side is already positive. Only rows after the balance date that are not
@@ -55,34 +55,34 @@ Partial Module GestionecambiProgetto
 
         ' The six rounding updates run before the difference query, so the sums and corrections
         ' below work on 2-decimal values.
-        sql = "update partitadoppia Set Eurodepositi = Round(Eurodepositi, 2) where dataTransazione > " & StringaData(Id_DataBilancio)
+        sql = "update " & NomeContabilità & " Set Eurodepositi = Round(Eurodepositi, 2) where dataTransazione > " & StringaData(Id_DataBilancio)
 
 
         cn.Execute(sql)
 
-        sql = "update partitadoppia Set EuroPrelievi = Round(EuroPrelievi, 2) where dataTransazione > " & StringaData(Id_DataBilancio)
+        sql = "update " & NomeContabilità & " Set EuroPrelievi = Round(EuroPrelievi, 2) where dataTransazione > " & StringaData(Id_DataBilancio)
 
 
         cn.Execute(sql)
 
-        sql = "update partitadoppia Set Importodepositi = Round(Importodepositi, 2) where dataTransazione > " & StringaData(Id_DataBilancio)
-
-
-        cn.Execute(sql)
-
-
-        sql = "update partitadoppia Set ImportoPrelievi = Round(ImportoPrelievi, 2) where dataTransazione > " & StringaData(Id_DataBilancio)
+        sql = "update " & NomeContabilità & " Set Importodepositi = Round(Importodepositi, 2) where dataTransazione > " & StringaData(Id_DataBilancio)
 
 
         cn.Execute(sql)
 
 
-        sql = "update partitadoppia Set DareRendiconto = Round(DareRendiconto, 2) where dataTransazione > " & StringaData(Id_DataBilancio)
+        sql = "update " & NomeContabilità & " Set ImportoPrelievi = Round(ImportoPrelievi, 2) where dataTransazione > " & StringaData(Id_DataBilancio)
 
 
         cn.Execute(sql)
 
-        sql = "update partitadoppia Set AvereRendiconto = Round(AvereRendiconto, 2) where dataTransazione > " & StringaData(Id_DataBilancio)
+
+        sql = "update " & NomeContabilità & " Set DareRendiconto = Round(DareRendiconto, 2) where dataTransazione > " & StringaData(Id_DataBilancio)
+
+
+        cn.Execute(sql)
+
+        sql = "update " & NomeContabilità & " Set AvereRendiconto = Round(AvereRendiconto, 2) where dataTransazione > " & StringaData(Id_DataBilancio)
 
 
         cn.Execute(sql)
@@ -231,6 +231,7 @@ Partial Module GestionecambiProgetto
             If PP > 10000 Then PP = P
 
             CambiApplicaEsercizioAperto.ProgressBar1.Value = CInt(PP)
+            On Error GoTo ErroreArrotondamento
 
             rs.MoveNext()
 
@@ -260,6 +261,13 @@ Partial Module GestionecambiProgetto
         cn.Execute(sql)
 
         cnc.Close()
+        Exit Sub
+ErroreArrotondamento:
+        If rrcd13.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            If rrcd13.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd13.CancelUpdate()
+            rrcd13.Close()
+        End If
+        Err.Raise(Err.Number, Err.Source, Err.Description)
     End Sub
 
 
@@ -271,7 +279,7 @@ Partial Module GestionecambiProgetto
 
 
         If IsNt(NomeContabilità) Then NomeContabilità = "Partitadoppia"
-        On Error Resume Next
+        On Error GoTo EDDD
 
         ' A row with a positive deposit amount but no report debit or credit gets one cent as its
         ' report debit.
@@ -434,6 +442,7 @@ Partial Module GestionecambiProgetto
             If PP > 10000 Then PP = P
 
             CambiApplicaEsercizioAperto.ProgressBar1.Value = CInt(PP)
+            On Error GoTo EDDD
 
 
             rs.MoveNext()
@@ -460,7 +469,11 @@ Partial Module GestionecambiProgetto
         Exit Sub
 EDDD:
         MsgBox(Err.Description)
-        Resume Next
+        If rrcd13.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            If rrcd13.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd13.CancelUpdate()
+            rrcd13.Close()
+        End If
+        Err.Raise(Err.Number, Err.Source, Err.Description)
 
     End Sub
 
