@@ -65,6 +65,7 @@ Partial Module GestionecambiProgetto
         sql &= vbCrLf + " And DareRendiconto >0"
         sql &= vbCrLf + " ORDER BY DareRendiconto DESC"
         sql &= vbCrLf + " )"
+        sql &= vbCrLf + " AND (ReportLocked=0 or ReportLocked IS NULL) "
         cn.Execute(sql)
 
         ' Once a step balances a transaction, its sum is no longer below zero and later steps skip
@@ -97,6 +98,7 @@ Partial Module GestionecambiProgetto
         sql &= vbCrLf + " And DareRendiconto >0"
         sql &= vbCrLf + " ORDER BY DareRendiconto DESC"
         sql &= vbCrLf + " )"
+        sql &= vbCrLf + " AND (ReportLocked=0 or ReportLocked IS NULL) "
         cn.Execute(sql)
 
         sql = " UPDATE " & NomeContabilità & ""
@@ -127,6 +129,7 @@ Partial Module GestionecambiProgetto
         sql &= vbCrLf + " And DareRendiconto >0"
         sql &= vbCrLf + " ORDER BY DareRendiconto DESC"
         sql &= vbCrLf + " )"
+        sql &= vbCrLf + " AND (ReportLocked=0 or ReportLocked IS NULL) "
         cn.Execute(sql)
 
         ' Last resort for the debit side: any line with a debit and no credit, whatever its
@@ -157,100 +160,104 @@ Partial Module GestionecambiProgetto
         sql &= vbCrLf + " And DareRendiconto >0"
         sql &= vbCrLf + " ORDER BY DareRendiconto DESC"
         sql &= vbCrLf + " )"
+        sql &= vbCrLf + " AND (ReportLocked=0 or ReportLocked IS NULL) "
         cn.Execute(sql)
 
 
         ' Credit-side cascade for transactions whose report debits exceed their credits. The
         ' excess goes onto the largest credit-only line, trying mastro 1, then 2, then any
         ' account.
-        sql = " UPDATE partitadoppia"
+        sql = " UPDATE " & NomeContabilità & ""
         sql &= vbCrLf + " SET"
         sql &= vbCrLf + " AvereRendiconto = AvereRendiconto "
-        sql &= vbCrLf + " + (SELECT Sum(DareRendiconto-AvereRendiconto) FROM Partitadoppia P1"
-        sql &= vbCrLf + " WHERE NumeroTransazione=partitadoppia.NumeroTransazione"
-        sql &= vbCrLf + " AND IdSede= partitadoppia.IdSede)"
+        sql &= vbCrLf + " + (SELECT Sum(DareRendiconto-AvereRendiconto) FROM " & NomeContabilità & " P1"
+        sql &= vbCrLf + " WHERE NumeroTransazione=" & NomeContabilità & ".NumeroTransazione"
+        sql &= vbCrLf + " AND IdSede= " & NomeContabilità & ".IdSede)"
         sql &= vbCrLf + " WHERE "
         sql &= vbCrLf + " DataTransazione > " & StringaData(Id_DataBilancio)
         sql &= vbCrLf + " And "
-        sql &= vbCrLf + " (Select Sum(EuroDepositi-EuroPrelievi) FROM Partitadoppia P1"
-        sql &= vbCrLf + " WHERE NumeroTransazione=partitadoppia.NumeroTransazione"
-        sql &= vbCrLf + " And IdSede= partitadoppia.IdSede)  = 0"
+        sql &= vbCrLf + " (Select Sum(EuroDepositi-EuroPrelievi) FROM " & NomeContabilità & " P1"
+        sql &= vbCrLf + " WHERE NumeroTransazione=" & NomeContabilità & ".NumeroTransazione"
+        sql &= vbCrLf + " And IdSede= " & NomeContabilità & ".IdSede)  = 0"
         sql &= vbCrLf + " And  "
-        sql &= vbCrLf + " (Select Sum(DareRendiconto-AvereRendiconto) FROM Partitadoppia P1"
-        sql &= vbCrLf + " WHERE NumeroTransazione=partitadoppia.NumeroTransazione"
-        sql &= vbCrLf + " And IdSede= partitadoppia.IdSede) > 0"
+        sql &= vbCrLf + " (Select Sum(DareRendiconto-AvereRendiconto) FROM " & NomeContabilità & " P1"
+        sql &= vbCrLf + " WHERE NumeroTransazione=" & NomeContabilità & ".NumeroTransazione"
+        sql &= vbCrLf + " And IdSede= " & NomeContabilità & ".IdSede) > 0"
         sql &= vbCrLf + " And AvereRendiconto > 0"
         sql &= vbCrLf + " And IdTransazione = "
         sql &= vbCrLf + " (Select TOP 1 IdTransazione"
-        sql &= vbCrLf + " FROM Partitadoppia p2"
+        sql &= vbCrLf + " FROM " & NomeContabilità & " p2"
         sql &= vbCrLf + " INNER JOIN Conti C2 On C2.IdConto= p2.idconto"
-        sql &= vbCrLf + " WHERE NumeroTransazione=partitadoppia.NumeroTransazione"
-        sql &= vbCrLf + " And P2.IdSede= partitadoppia.IdSede"
+        sql &= vbCrLf + " WHERE NumeroTransazione=" & NomeContabilità & ".NumeroTransazione"
+        sql &= vbCrLf + " And P2.IdSede= " & NomeContabilità & ".IdSede"
         sql &= vbCrLf + " And C2.IdMastro=1"
         sql &= vbCrLf + " And AvereRendiconto >0"
         sql &= vbCrLf + " And DareRendiconto =0"
         sql &= vbCrLf + " ORDER By AvereRendiconto DESC"
         sql &= vbCrLf + " )"
+        sql &= vbCrLf + " AND (ReportLocked=0 or ReportLocked IS NULL) "
 
         cn.Execute(sql)
 
-        sql = " UPDATE partitadoppia"
+        sql = " UPDATE " & NomeContabilità & ""
         sql &= vbCrLf + " SET"
         sql &= vbCrLf + " AvereRendiconto = AvereRendiconto "
-        sql &= vbCrLf + " + (SELECT Sum(DareRendiconto-AvereRendiconto) FROM Partitadoppia P1"
-        sql &= vbCrLf + " WHERE NumeroTransazione=partitadoppia.NumeroTransazione"
-        sql &= vbCrLf + " AND IdSede= partitadoppia.IdSede)"
+        sql &= vbCrLf + " + (SELECT Sum(DareRendiconto-AvereRendiconto) FROM " & NomeContabilità & " P1"
+        sql &= vbCrLf + " WHERE NumeroTransazione=" & NomeContabilità & ".NumeroTransazione"
+        sql &= vbCrLf + " AND IdSede= " & NomeContabilità & ".IdSede)"
         sql &= vbCrLf + " WHERE "
         sql &= vbCrLf + " DataTransazione > " & StringaData(Id_DataBilancio)
         sql &= vbCrLf + " And "
-        sql &= vbCrLf + " (Select Sum(EuroDepositi-EuroPrelievi) FROM Partitadoppia P1"
-        sql &= vbCrLf + " WHERE NumeroTransazione=partitadoppia.NumeroTransazione"
-        sql &= vbCrLf + " And IdSede= partitadoppia.IdSede)  = 0"
+        sql &= vbCrLf + " (Select Sum(EuroDepositi-EuroPrelievi) FROM " & NomeContabilità & " P1"
+        sql &= vbCrLf + " WHERE NumeroTransazione=" & NomeContabilità & ".NumeroTransazione"
+        sql &= vbCrLf + " And IdSede= " & NomeContabilità & ".IdSede)  = 0"
         sql &= vbCrLf + " And  "
-        sql &= vbCrLf + " (Select Sum(DareRendiconto-AvereRendiconto) FROM Partitadoppia P1"
-        sql &= vbCrLf + " WHERE NumeroTransazione=partitadoppia.NumeroTransazione"
-        sql &= vbCrLf + " And IdSede= partitadoppia.IdSede) > 0"
+        sql &= vbCrLf + " (Select Sum(DareRendiconto-AvereRendiconto) FROM " & NomeContabilità & " P1"
+        sql &= vbCrLf + " WHERE NumeroTransazione=" & NomeContabilità & ".NumeroTransazione"
+        sql &= vbCrLf + " And IdSede= " & NomeContabilità & ".IdSede) > 0"
         sql &= vbCrLf + " And AvereRendiconto > 0"
         sql &= vbCrLf + " And IdTransazione = "
         sql &= vbCrLf + " (Select TOP 1 IdTransazione"
-        sql &= vbCrLf + " FROM Partitadoppia p2"
+        sql &= vbCrLf + " FROM " & NomeContabilità & " p2"
         sql &= vbCrLf + " INNER JOIN Conti C2 On C2.IdConto= p2.idconto"
-        sql &= vbCrLf + " WHERE NumeroTransazione=partitadoppia.NumeroTransazione"
-        sql &= vbCrLf + " And P2.IdSede= partitadoppia.IdSede"
+        sql &= vbCrLf + " WHERE NumeroTransazione=" & NomeContabilità & ".NumeroTransazione"
+        sql &= vbCrLf + " And P2.IdSede= " & NomeContabilità & ".IdSede"
         sql &= vbCrLf + " And C2.IdMastro=2"
         sql &= vbCrLf + " And AvereRendiconto >0"
         sql &= vbCrLf + " And DareRendiconto =0"
         sql &= vbCrLf + " ORDER By AvereRendiconto DESC"
         sql &= vbCrLf + " )"
+        sql &= vbCrLf + " AND (ReportLocked=0 or ReportLocked IS NULL) "
 
         cn.Execute(sql)
 
-        sql = " UPDATE partitadoppia"
+        sql = " UPDATE " & NomeContabilità & ""
         sql &= vbCrLf + " SET"
         sql &= vbCrLf + " AvereRendiconto = AvereRendiconto "
-        sql &= vbCrLf + " + (SELECT Sum(DareRendiconto-AvereRendiconto) FROM Partitadoppia P1"
-        sql &= vbCrLf + " WHERE NumeroTransazione=partitadoppia.NumeroTransazione"
-        sql &= vbCrLf + " AND IdSede= partitadoppia.IdSede)"
+        sql &= vbCrLf + " + (SELECT Sum(DareRendiconto-AvereRendiconto) FROM " & NomeContabilità & " P1"
+        sql &= vbCrLf + " WHERE NumeroTransazione=" & NomeContabilità & ".NumeroTransazione"
+        sql &= vbCrLf + " AND IdSede= " & NomeContabilità & ".IdSede)"
         sql &= vbCrLf + " WHERE "
         sql &= vbCrLf + " DataTransazione > " & StringaData(Id_DataBilancio)
         sql &= vbCrLf + " And "
-        sql &= vbCrLf + " (Select Sum(EuroDepositi-EuroPrelievi) FROM Partitadoppia P1"
-        sql &= vbCrLf + " WHERE NumeroTransazione=partitadoppia.NumeroTransazione"
-        sql &= vbCrLf + " And IdSede= partitadoppia.IdSede)  = 0"
+        sql &= vbCrLf + " (Select Sum(EuroDepositi-EuroPrelievi) FROM " & NomeContabilità & " P1"
+        sql &= vbCrLf + " WHERE NumeroTransazione=" & NomeContabilità & ".NumeroTransazione"
+        sql &= vbCrLf + " And IdSede= " & NomeContabilità & ".IdSede)  = 0"
         sql &= vbCrLf + " And  "
-        sql &= vbCrLf + " (Select Sum(DareRendiconto-AvereRendiconto) FROM Partitadoppia P1"
-        sql &= vbCrLf + " WHERE NumeroTransazione=partitadoppia.NumeroTransazione"
-        sql &= vbCrLf + " And IdSede= partitadoppia.IdSede) > 0"
+        sql &= vbCrLf + " (Select Sum(DareRendiconto-AvereRendiconto) FROM " & NomeContabilità & " P1"
+        sql &= vbCrLf + " WHERE NumeroTransazione=" & NomeContabilità & ".NumeroTransazione"
+        sql &= vbCrLf + " And IdSede= " & NomeContabilità & ".IdSede) > 0"
         sql &= vbCrLf + " And AvereRendiconto > 0"
         sql &= vbCrLf + " And IdTransazione = "
         sql &= vbCrLf + " (Select TOP 1 IdTransazione"
-        sql &= vbCrLf + " FROM Partitadoppia p2"
-        sql &= vbCrLf + " WHERE NumeroTransazione=partitadoppia.NumeroTransazione"
-        sql &= vbCrLf + " And P2.IdSede= partitadoppia.IdSede"
+        sql &= vbCrLf + " FROM " & NomeContabilità & " p2"
+        sql &= vbCrLf + " WHERE NumeroTransazione=" & NomeContabilità & ".NumeroTransazione"
+        sql &= vbCrLf + " And P2.IdSede= " & NomeContabilità & ".IdSede"
         sql &= vbCrLf + " And AvereRendiconto >0"
         sql &= vbCrLf + " And DareRendiconto =0"
         sql &= vbCrLf + " ORDER By AvereRendiconto DESC"
         sql &= vbCrLf + " )"
+        sql &= vbCrLf + " AND (ReportLocked=0 or ReportLocked IS NULL) "
 
         cn.Execute(sql)
 
@@ -387,9 +394,9 @@ Partial Module GestionecambiProgetto
                 On Error Resume Next
                 PP = PP + P
                 ' Rounding can make P slightly too large. With 7 records P is 1428.571429, and
-                ' seven steps reach 10000.000003, so the value wraps back to one step instead.
+                ' seven steps reach 10000.000003, so the value is held at 10000 instead.
                 If PP > 10000 Then
-                    PP = P
+                    PP = 10000
                 End If
                 CambiApplicaEsercizioAperto.ProgressBar1.Value = PP
                 rs.MoveNext()
