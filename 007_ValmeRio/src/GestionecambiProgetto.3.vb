@@ -135,14 +135,14 @@ Partial Module GestionecambiProgetto
         VariabiliComuni.sql += vbCrLf + " [Fine] smalldatetime NULL,"
         VariabiliComuni.sql += vbCrLf + " [GrossBirr] Decimal (18,2) NULL ,"
         VariabiliComuni.sql += vbCrLf + " [NetEuro] Decimal (18,2) NULL ,"
-        ' Decimal(18,2) holds two decimals, so a rate rounded to 6 decimals is stored here
-        ' with two.
-        VariabiliComuni.sql += vbCrLf + " [TassoCalcolato] Decimal (18,2) NULL ,"
+        ' Decimal(18,6) holds the 6 decimals the rate is rounded to.
+        VariabiliComuni.sql += vbCrLf + " [TassoCalcolato] Decimal (18,6) NULL ,"
         VariabiliComuni.sql += vbCrLf + " [IdValuta] int NULL,"
         VariabiliComuni.sql += vbCrLf + " [IdSede] int NULL,"
         VariabiliComuni.sql += vbCrLf + " [IdAutoNumber] int not NULL identity(1,1)"
         VariabiliComuni.sql += vbCrLf + " )"
         cn_temp.Execute(VariabiliComuni.sql)
+        cn_temp.Execute("ALTER TABLE TmpCambi ALTER COLUMN TassoCalcolato Decimal (18,6) NULL")
 
         cn_temp.Execute("Delete  from TmpCambi")
 
@@ -678,7 +678,7 @@ Partial Module GestionecambiProgetto
                                 Call Applica_direttoNew(J1, Tasso, DataImpostata, DataTransazione, Option5, DataF)
 
                                 Call Applica_direttoValutaNew(J1, Tasso, DataImpostata, DataTransazione, Option5, DataF)
-                                If DataImpostata < DataDef Then
+                                If DataImpostata <= DataTransazione Then
                                     'inserire il tasso nel DB localmente
                                     VariabiliComuni.sql = "select * from TmpCambi"
                                     rrcd20.Open(VariabiliComuni.sql, cn_temp, adOpenKeyset, adLockPessimistic)
@@ -1220,22 +1220,6 @@ Partial Module GestionecambiProgetto
                         MyXl.Application.Cells(NV, NC).Value = Math.Round(MyXl.Application.Cells(NV, NC - 2).Value / MyXl.Application.Cells(NV, NC - 1).Value, 5)
                     End If
 
-                    GrossBirr = GrossBirr + rrcd1.Fields("grossbirr").Value
-                    If IsNt(rrcd1.Fields("netTransferred").Value) = False Then
-                        NetEuro = NetEuro + rrcd1.Fields("netTransferred").Value
-                    Else
-                        If IsNt(NetEuro) = True Then
-                            NetEuro = 1
-                        End If
-                    End If
-                    GrossBirr = GrossBirr + rrcd1.Fields("grossbirr").Value
-                    If IsNt(rrcd1.Fields("netTransferred").Value) = False Then
-                        NetEuro = NetEuro + rrcd1.Fields("netTransferred").Value
-                    Else
-                        If IsNt(NetEuro) = True Then
-                            NetEuro = 1
-                        End If
-                    End If
             End Select
 
             ' The current purchase date, without the one-day shift, becomes the start of the
@@ -1418,7 +1402,7 @@ Partial Module GestionecambiProgetto
             Passo_attuale = Passo_attuale + Passi
             If IsLd("cambidiretti") = True Then
                 If Passo_attuale > CambiDiretti.ProgressBar1.Maximum Then Passo_attuale = CambiDiretti.ProgressBar1.Maximum
-                CambiDiretti.ProgressBar1.Value = PP
+                CambiDiretti.ProgressBar1.Value = CInt(Passo_attuale)
             End If
             rrcd0.MoveNext()
         Loop
