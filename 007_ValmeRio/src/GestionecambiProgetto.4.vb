@@ -110,6 +110,7 @@ Partial Module GestionecambiProgetto
         On Error GoTo L1
 
         rrcd30.Open(TblOutput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+        If rrcd30.State <> ADODB.ObjectStateEnum.adStateOpen Then Exit Sub
 
         Do While Not rrcd30.EOF
             If rrcd30.EOF Or rrcd30.BOF Then Exit Do
@@ -124,8 +125,9 @@ Partial Module GestionecambiProgetto
             End If
             ' Only TassoCalcolato is passed on and written below. Each fallback supplies it from
             ' the other field, and a null result defaults to 1.
-            TassoCalcolato = 1 / rrcd30.Fields("TassoCalcolato").Value
-            If IsNt(TassoCalcolato) Then
+            If Not IsNt(rrcd30.Fields("TassoCalcolato").Value) Then
+                TassoCalcolato = 1 / rrcd30.Fields("TassoCalcolato").Value
+            Else
                 TassoCalcolato = 1 / rrcd30.Fields("Tasso").Value
             End If
             If IsNt(Tasso) Or Tasso = 1 Then
