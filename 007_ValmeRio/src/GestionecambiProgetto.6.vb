@@ -549,8 +549,8 @@ Partial Module GestionecambiProgetto
 
                 End If
 
-                ' Once reached, this stays in effect until the Sub exits. Errors from the later
-                ' queries, the row updates and the closing statements are then skipped rather than
+                ' This covers only the progress bar updates below, and normal error handling
+                ' returns before MoveNext. Errors from those updates are skipped rather than
                 ' raised.
                 On Error Resume Next
                 PP = PP + P
@@ -563,10 +563,10 @@ Partial Module GestionecambiProgetto
                     Gestione_BudgetReportAndSAL.ProgressBar1.Value = PP
                 ElseIf TreatForms.IsLd("Gestione_BudgetReportAndSALExtra") Then
                     Gestione_BudgetReportAndSALExtra.ProgressBar1.Value = PP
-                ElseIf TreatForms.IsLd("CambiReportApplica") Then
-                    CambiReportApplica.ProgressBar1.Value = PP
                 ElseIf TreatForms.IsLd("Cambi_Applica") Then
                     Cambi_applica.ProgressBar1.Value = PP
+                ElseIf TreatForms.IsLd("CambiReportApplica") Then
+                    CambiReportApplica.ProgressBar1.Value = PP
                 ElseIf TreatForms.IsLd("Cambi_ApplicaInforEuro") Then
                     Cambi_ApplicaInforEuro.ProgressBar1.Value = PP
                 ElseIf TreatForms.IsLd("Cambi_ApplicaInforEuroFree") Then
@@ -584,6 +584,7 @@ Partial Module GestionecambiProgetto
                 ElseIf TreatForms.IsLd("CambiApplicaUICSstati") Then
                     CambiApplicaUicStati.ProgressBar1.Value = PP
                 End If
+                On Error GoTo 0
                 rs.MoveNext()
             Loop
         End If
