@@ -21,9 +21,8 @@ Partial Module GestionecambiProgetto
         DataState = DataStartElaborazioneCambi()
         rs = New ADODB.Recordset
 
-        ' From here on, a failing statement is skipped and the next one still runs, so a partly
-        ' applied run raises no error.
-        On Error Resume Next
+        ' From here on, a failing statement raises its error to the caller.
+        On Error GoTo 0
 
 
         ' Gives a deposit row 0.01 instead of zero in the reporting column, but only when the row
@@ -87,7 +86,7 @@ Partial Module GestionecambiProgetto
         End If
 
         ' Rounds to two decimals only for transactions after Id_DataBilancio.
-        sql = "update partitadoppia Set Eurodepositi = Round(Eurodepositi, 2) where dataTransazione > " &
+        sql = "update " & NomeContabilità & " Set Eurodepositi = Round(Eurodepositi, 2) where dataTransazione > " &
             StringaData(Id_DataBilancio)
 
         If Not IsNothing.IsNt(C_Progetto) Then
@@ -97,7 +96,7 @@ Partial Module GestionecambiProgetto
         End If
         cn.Execute(sql)
 
-        sql = "update partitadoppia Set EuroPrelievi = Round(EuroPrelievi, 2) where dataTransazione > " &
+        sql = "update " & NomeContabilità & " Set EuroPrelievi = Round(EuroPrelievi, 2) where dataTransazione > " &
             StringaData(Id_DataBilancio)
 
         If Not IsNothing.IsNt(C_Progetto) Then
@@ -108,7 +107,7 @@ Partial Module GestionecambiProgetto
         cn.Execute(sql)
 
 
-        sql = "update partitadoppia Set Importodepositi = Round(Importodepositi, 2) where dataTransazione > " &
+        sql = "update " & NomeContabilità & " Set Importodepositi = Round(Importodepositi, 2) where dataTransazione > " &
             StringaData(Id_DataBilancio)
 
         If Not IsNothing.IsNt(C_Progetto) Then
@@ -118,7 +117,7 @@ Partial Module GestionecambiProgetto
         End If
         cn.Execute(sql)
 
-        sql = "update partitadoppia Set ImportoPrelievi = Round(ImportoPrelievi, 2) where dataTransazione > " &
+        sql = "update " & NomeContabilità & " Set ImportoPrelievi = Round(ImportoPrelievi, 2) where dataTransazione > " &
             StringaData(Id_DataBilancio)
 
         If Not IsNothing.IsNt(C_Progetto) Then
@@ -216,7 +215,7 @@ Partial Module GestionecambiProgetto
             CambiApplicaInforEuroStati.ProgressBar1.Visible = True
         ElseIf TreatForms.IsLd("CambiApplicaUICSedi") Then
             CambiApplicaUicSedi.ProgressBar1.Visible = True
-        ElseIf TreatForms.IsLd("CambiApplicaUICSstati") Then
+        ElseIf TreatForms.IsLd("CambiApplicaUICStati") Then
             CambiApplicaUicStati.ProgressBar1.Visible = True
         End If
 
@@ -295,10 +294,10 @@ Partial Module GestionecambiProgetto
                     Gestione_BudgetReportAndSAL.ProgressBar1.Value = PP
                 ElseIf TreatForms.IsLd("Gestione_BudgetReportAndSALExtra") Then
                     Gestione_BudgetReportAndSALExtra.ProgressBar1.Value = PP
-                ElseIf TreatForms.IsLd("CambiReportApplica") Then
-                    CambiReportApplica.ProgressBar1.Value = PP
                 ElseIf TreatForms.IsLd("Cambi_Applica") Then
                     Cambi_applica.ProgressBar1.Value = PP
+                ElseIf TreatForms.IsLd("CambiReportApplica") Then
+                    CambiReportApplica.ProgressBar1.Value = PP
                 ElseIf TreatForms.IsLd("Cambi_ApplicaInforEuro") Then
                     Cambi_ApplicaInforEuro.ProgressBar1.Value = PP
                 ElseIf TreatForms.IsLd("Cambi_ApplicaInforEuroFree") Then
@@ -313,9 +312,10 @@ Partial Module GestionecambiProgetto
                     CambiApplicaInforEuroStati.ProgressBar1.Value = PP
                 ElseIf TreatForms.IsLd("CambiApplicaUICSedi") Then
                     CambiApplicaUicSedi.ProgressBar1.Value = PP
-                ElseIf TreatForms.IsLd("CambiApplicaUICSstati") Then
+                ElseIf TreatForms.IsLd("CambiApplicaUICStati") Then
                     CambiApplicaUicStati.ProgressBar1.Value = PP
                 End If
+                On Error GoTo 0
 
 
                 rs.MoveNext()
