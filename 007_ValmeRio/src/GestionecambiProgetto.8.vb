@@ -110,6 +110,7 @@ Partial Module GestionecambiProgetto
       Diff = 0
 
       If rs.EOF Then
+         rs.Close()
          GoTo EndControllaArrotondamentoBilLoco
       Else
          While Not rs.EOF
@@ -180,9 +181,9 @@ Partial Module GestionecambiProgetto
       Exit Sub
 
 Errore_ControllaArrotondamentoBilLoco:
-      ' Stop halts in the debugger. Resume Next then continues with the statement after the one
-      ' that failed.
-      Stop
+      ' Stop halts in the debugger when one is attached. Resume Next then continues with the
+      ' statement after the one that failed.
+      If System.Diagnostics.Debugger.IsAttached Then Stop
       Resume Next
 EndControllaArrotondamentoBilLoco:
    End Sub
@@ -323,9 +324,9 @@ EndControllaArrotondamentoBilLoco:
 
       Diff = 0
       If rs.EOF Then
-         ' With no unbalanced groups this jumps straight to End Sub, so the two Rendiconto updates
-         ' below run only when at least one group was corrected.
-         GoTo EndControllaArrotondamentoBilLoco
+         ' With no unbalanced groups this skips the loop and goes on to close the recordset and
+         ' run the two Rendiconto updates below.
+         GoTo ChiusuraControllaArrotondamentoSoloDare_Avere
       Else
          While Not rs.EOF
             Num_transazione = rs("numerotransazione").Value
@@ -394,6 +395,7 @@ EndControllaArrotondamentoBilLoco:
             rs.MoveNext()
          End While
       End If
+ChiusuraControllaArrotondamentoSoloDare_Avere:
       rs.Close()
 
       ' Rows in euro copy the corrected euro amounts into the Rendiconto columns. Rows where
@@ -430,7 +432,7 @@ EndControllaArrotondamentoBilLoco:
       Exit Sub
 
 Errore_ControllaArrotondamentoBilLoco:
-      Stop
+      If System.Diagnostics.Debugger.IsAttached Then Stop
       Resume Next
 EndControllaArrotondamentoBilLoco:
    End Sub
