@@ -36,7 +36,7 @@ Partial Module GestionecambiProgetto
         ' below.
         sql = sql & vbCrLf & " sum(eurodepositi-europrelievi) <>0"
 
-        rsQ.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+        rsQ.Open(sql, cnx, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         d = 0
 
