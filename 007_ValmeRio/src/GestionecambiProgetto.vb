@@ -293,7 +293,7 @@ Errore:
                 Ssql = Ssql & " order by datatransazione "
                 .Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                 ' With no transfers at all, the rate falls back to 1.
-                If .EOF Or IsNt(.Fields("dataTransazione").Value) Then
+                If .EOF OrElse IsNt(.Fields("dataTransazione").Value) Then
                     TassoLifo = 1
                     .Close()
                     Exit Function
