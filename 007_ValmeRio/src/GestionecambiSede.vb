@@ -1,5 +1,6 @@
 Imports adodb
 Imports System.Math
+Imports System.Globalization
 
 Module GestionecambiSede
     Dim ii As Integer
@@ -22,7 +23,12 @@ Module GestionecambiSede
         End With
         ' Every id appends " or idValuta = ". Cutting 14 characters removes the last one and
         ' leaves a trailing space, so the result can go straight into a WHERE clause.
-        StringaValuta = Left(StringaValuta, Len(StringaValuta) - 14)
+        ' With no matching currency the filter matches no row.
+        If Len(StringaValuta) > 14 Then
+            StringaValuta = Left(StringaValuta, Len(StringaValuta) - 14)
+        Else
+            StringaValuta = " 1 = 0 "
+        End If
     End Function
 
     Private Function StringaValutaStato(ByRef C_Valuta As String) As String
@@ -32,9 +38,8 @@ Module GestionecambiSede
     End Function
 
     Private Sub Applica_Temporanea(ByRef C_Valuta As Double, ByRef Inizio As Date, ByRef Fine As Date, ByRef Tasso As Decimal, ByRef Option5 As Boolean, ByRef DataF As Integer)
-        ' Any error in building or running the update is ignored, so the caller gets no failure
-        ' signal.
-        On Error Resume Next
+        ' Any error in building or running the update is passed on to the caller.
+        On Error GoTo 0
         Dim Ta As String
         ' Each computer name gets its own work table, so machines do not overwrite each other's
         ' pending rows.
@@ -42,9 +47,9 @@ Module GestionecambiSede
         sql = " update " & Ta & " set  "
         ' Importo times 1,000,000 divided by the scaled rate equals importo / Tasso. For example,
         ' Tasso 1.25 and importo 100 give 100 * 1000000 / 1250000 = 80.00.
-        sql = sql & vbCrLf & " europrelievi = round(importoprelievi * 1000000/ " & CStr(CDec(Tasso * 1000000)) & ", 2),"
-        sql = sql & vbCrLf & " eurodepositi = round(importodepositi * 1000000/ " & CStr(CDec(Tasso * 1000000)) & ", 2)"
-        sql = sql & vbCrLf & ", tassocambio = round( " & CStr(Tasso * 1000000) & "/1000000, 2)"
+        sql = sql & vbCrLf & " europrelievi = round(importoprelievi * 1000000/ " & CDec(Tasso * 1000000).ToString(CultureInfo.InvariantCulture) & ", 2),"
+        sql = sql & vbCrLf & " eurodepositi = round(importodepositi * 1000000/ " & CDec(Tasso * 1000000).ToString(CultureInfo.InvariantCulture) & ", 2)"
+        sql = sql & vbCrLf & ", tassocambio = round( " & CDec(Tasso * 1000000).ToString(CultureInfo.InvariantCulture) & "/1000000, 2)"
         sql = sql & vbCrLf & " where "
         sql = sql & vbCrLf & " ("
         sql = sql & vbCrLf & " (Definito =0 or Definito is null) "
@@ -74,7 +79,7 @@ Module GestionecambiSede
         cn.Execute(sql)
     End Sub
     Private Sub Applica_TemporaneaStato(ByRef C_Valuta As Double, ByRef Inizio As Date, ByRef Fine As Date, ByRef Tasso As Decimal, ByRef Option5 As Boolean, ByRef DataF As Integer)
-        On Error Resume Next
+        On Error GoTo 0
         Dim Ta As String
         Ta = "InserimentoProgetto" & Controlla_stringa(NomePc)
         sql = " update " & Ta & " set  "
