@@ -172,7 +172,7 @@ L0:     MsgBox(Err.Description)
         EseguiSqlComm(sql)
         sql = "Delete from ContattiRaggruppaBadge WHERE NOT BadgeNuovo >'0' or BadgeNuovo Is Null"
         EseguiSqlComm(sql)
-        sql = "Delete from ContattiRaggruppaBadge WHERE Not Exists (Select BadgeNuovo from Contatti where BadgeNuovo=ContattiRaggruppaBadge.BadgeNuovo)"
+        sql = "Delete from ContattiRaggruppaBadge WHERE Not Exists (Select Badge from Contatti where Badge=ContattiRaggruppaBadge.BadgeNuovo)"
         EseguiSqlComm(sql)
 
         ' Only mappings whose old contact still exists, or still has ledger rows, are replayed.
@@ -200,9 +200,9 @@ L0:     MsgBox(Err.Description)
         rrcd0.Close()
         ' The scalar subquery yields NULL when a badge has no mapping. The second condition stops
         ' such ledger rows from losing their badge.
-        sql = "update partitadoppia set Badge = (Select BadgeNuovo FROM ContattiRaggruppaBadge  where BadgeCancella =partitadoppia.Badge) " &
+        sql = "update partitadoppia set Badge = (Select Max(BadgeNuovo) FROM ContattiRaggruppaBadge  where BadgeCancella =partitadoppia.Badge) " &
                 vbCrLf & " WHERE NOT Badge IS NUll" &
-                vbCrLf & " AND  NOT (Select BadgeNuovo FROM ContattiRaggruppaBadge  where BadgeCancella =partitadoppia.Badge) IS NUll"
+                vbCrLf & " AND  NOT (Select Max(BadgeNuovo) FROM ContattiRaggruppaBadge  where BadgeCancella =partitadoppia.Badge) IS NUll"
         cn.Execute(sql)
         cn.Execute("delete from ContattiRaggruppa where idcancella =0")
         cn.Execute("delete from ContattiRaggruppa where IdNuovo =0")
@@ -353,9 +353,10 @@ L0:     MsgBox(Err.Description)
         sql = "DROP TABLE  ContattiRaggruppaTMP "
         cn.Execute(sql)
         Exit Sub
-' Any failure is skipped without a message, and the rebuild continues with the next statement.
-L0:
-        Resume Next
+' Any failure is shown and its SQL saved, and the rebuild stops so the original tables are kept.
+L0:     MsgBox(Err.Description)
+        SalvaInTxtComando(sql)
+        Exit Sub
     End Sub
 
 End Module
