@@ -471,6 +471,12 @@ ErrorF_ValoreBudgetConto:
             TblInput = TblInput & " Sum( " & Nome_Budget & ".BudgetRevised3) * 10000 / " & Int(F_TassoBudget(idprogetto) * 10000) & "AS BudgetRevised3, "
             TblInput = TblInput & " Sum( " & Nome_Budget & ".BudgetRevised4) * 10000 / " & Int(F_TassoBudget(idprogetto) * 10000) & "AS BudgetRevised4, "
             TblInput = TblInput & " Sum( " & Nome_Budget & ".BudgetRevised5) * 10000 / " & Int(F_TassoBudget(idprogetto) * 10000) & "AS BudgetRevised5 "
+        Else
+            TblInput = TblInput & " Sum( " & Nome_Budget & ".BudgetRevised1) AS BudgetRevised1, "
+            TblInput = TblInput & " Sum( " & Nome_Budget & ".BudgetRevised2) AS BudgetRevised2, "
+            TblInput = TblInput & " Sum( " & Nome_Budget & ".BudgetRevised3) AS BudgetRevised3, "
+            TblInput = TblInput & " Sum( " & Nome_Budget & ".BudgetRevised4) AS BudgetRevised4, "
+            TblInput = TblInput & " Sum( " & Nome_Budget & ".BudgetRevised5) AS BudgetRevised5 "
         End If
         TblInput = TblInput & " FROM " & Nome_Budget
         rs.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
@@ -725,7 +731,6 @@ ErrorF_ValoreBudgetEuro:
             ' expenses above.
             i = 1
             rrcd1.Fields("Budget_1_1").Value = rrcd1.Fields("Budget_1_1").Value * ArrayValute(i)
-            rrcd1.Fields("BudgetApproved").Value = rrcd1.Fields("BudgetApproved").Value * ArrayValute(i)
             i = i + 1
             rrcd1.Fields("Budget_2_1").Value = rrcd1.Fields("Budget_2_1").Value * ArrayValute(i)
             i = i + 1
