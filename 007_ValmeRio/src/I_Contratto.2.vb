@@ -25,7 +25,13 @@ Partial Friend Class I_Contratto
     ' The partner share is whatever is left of the contract after the other four shares. For
     ' example, a contract of 10.000,00 with 6.000,00, 2.000,00, 1.000,00 and 500,00 leaves 500,00
     ' here. A negative result is not rejected.
+    Err.Clear()
     ContributoONG.Text = FormatNumber(CDbl(Contratto.Text) + 0 - (CDbl(ContributoEf.Text) + 0) - (CDbl(ContributoCP.Text) + 0) - (CDbl(ContributoAL.Text) + 0) - (CDbl(ContributoOngV.Text) + 0), 2)
+    If Err.Number <> 0 Then
+      MsgBox(S_NonCompleto(), MsgBoxStyle.Exclamation)
+      Contratto.Focus()
+      Exit Sub
+    End If
 
     ' Confirmation comes before the remaining checks. Answering No leaves every field as it is.
     Risp = S_Salvo()
