@@ -38,7 +38,7 @@ Partial Friend Class I_Contratto
 		' account is replaced only when F_Anagrafica returns True.
 		If Not IsNt(C_ContoDA) Then
 			
-			If F_Anagrafica(C_ContoDCp) Then
+			If F_Anagrafica(C_ContoDA) Then
 				C_ContoDA = F_IdContoContatti(C_ContattoA)
 				Data7.Text = CaricaValore("conti", "nomeconto", "idconto", C_ContoDA)
 			End If
