@@ -378,7 +378,7 @@ Friend Class I_DiffCambi
     ''' the euro box is empty.
     ''' </summary>
     Private Sub V_Euro_Enter(eventSender As Object, eventArgs As EventArgs) Handles V_Euro.Enter
-        If Not IsNt(V_Valuta) And IsNt(V_Euro.Text) Then
+        If Not IsNt(V_Valuta.Text) And IsNt(V_Euro.Text) Then
             V_Euro.Text = Cambio((DC_Valuta.Text), CDbl(V_Valuta.Text), Iddate.Text)
         End If
         With V_Euro
@@ -736,7 +736,7 @@ Prosegvo:
 
             If IsNt(C_SedeCompetenzaDebito) Then
                 C_SedeCompetenzaDebito = Id_SedeGlobale
-                If IsNt(C_SedeCompetenzaDebito) Then
+                If IsNt(C_SedeAmmDebito) Then
                     C_SedeAmmDebito = C_SedeCompetenzaDebito
                 End If
             End If
