@@ -886,8 +886,8 @@ Errore_Rilevato:
                     V_Valuta.Text = .Fields("importodepositi").Value
                     V_Euro.Text = .Fields("eurodepositi").Value
                 Else
-                    V_Valuta.Text = .Fields("importodepositi").Value * (-1)
-                    V_Euro.Text = .Fields("eurodepositi").Value * (-1)
+                    V_Valuta.Text = .Fields("importoprelievi").Value * (-1)
+                    V_Euro.Text = .Fields("europrelievi").Value * (-1)
                 End If
 
             End If
@@ -1063,7 +1063,7 @@ Errore_Rilevato:
         If IsNt(C_progetto_Debito) = False And C_progetto_Debito > 10000001 Then
             C_SedeCompetenzaDebito = Sede_progetto(C_progetto_Debito)
         End If
-        On Error Resume Next
+        On Error GoTo 0
         sql = "select * from partitadoppia"
         sql = sql & vbCrLf & "WHERE  not "
         sql = sql & vbCrLf & "("
@@ -1188,6 +1188,7 @@ Errore_Rilevato:
             .Fields("AValuta").Value = .Fields("importoprelievi").Value * 0
 
 
+            On Error GoTo 0
             Cn_rcd1Update(rrcd4)
         End With
         ' rrcd4 is reused for the counter row, so it has to be closed before the second Open.
