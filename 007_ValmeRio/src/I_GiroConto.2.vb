@@ -42,7 +42,7 @@ Partial Friend Class I_GiroConto
 
     Private Sub V_Euro_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles V_Euro.Enter
 
-        If Not IsNothing.IsNt(V_Valuta) And (Check3.CheckState <> 1) Then
+        If Not IsNothing.IsNt(V_Valuta.Text) And (Check3.CheckState <> 1) Then
             V_Euro.Text = CambiUtilizza.Cambio(DC_Valuta.Text, V_Valuta.Text, Iddate.Text)
         End If
         With V_Euro
@@ -382,7 +382,7 @@ proseguecerca:
         Else
             If IsNothing.IsNt(C_SedeCompetenzaDebito) Then
                 C_SedeCompetenzaDebito = Id_SedeGlobale
-                If IsNothing.IsNt(C_SedeCompetenzaDebito) Then
+                If IsNothing.IsNt(C_SedeAmmDebito) Then
                     C_SedeAmmDebito = C_SedeCompetenzaDebito
                 End If
             End If
@@ -456,6 +456,7 @@ proseguecerca:
         If Asc(e.KeyChar) = 13 Or Asc(e.KeyChar) = 9 Then
 
             If IsNothing.IsNt(C_SedeAmmDebito) Then
+                C_SedeAmmDebito = C_SedeCompetenzaDebito
                 ComboSedeAmm.Text = CaricaValore("elencosedi", "città", "idsede", C_SedeAmmDebito)
             End If
             DCDebito.Focus()
