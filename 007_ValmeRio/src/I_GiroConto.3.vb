@@ -11,14 +11,14 @@ Partial Friend Class I_GiroConto
     Public WithEvents ComboSede1 As System.Windows.Forms.ComboBox
     Private Sub Command1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command1.Click
 
-        ' From here on, a step that raises an error does not stop the steps after it, including
-        ' the saves and the link row.
-        On Error Resume Next
+        ' From here on, a step that raises an error stops the steps after it, including
+        ' the saves and the link row, and the error is shown.
+        On Error GoTo ErrGiroConto
         If Not IsDate(Iddate.Text) Then MsgBox(S_WrongDate(), MsgBoxStyle.Critical) : Iddate.Focus() : Exit Sub
 
         If IsNt(C_progetto_Debito) Then DcProgetto.Focus() : Exit Sub
 
-        If IsNt(C_progetto_Credito) Then DcProgetto.Focus() : Exit Sub
+        If IsNt(C_progetto_Credito) Then DcProgetto1.Focus() : Exit Sub
 
         ' Projects with an id above 10000001 take their competence office from the project itself,
         ' replacing the office picked in the combo.
@@ -44,6 +44,9 @@ Partial Friend Class I_GiroConto
         ' A currency code above 1001 also needs the amount in that currency; codes up to 1001 need
         ' only the euro amount.
         If C_Valuta > 1001 And IsNt(V_Valuta.Text) Then MsgBox(S_NonCompleto, MsgBoxStyle.OkOnly) : V_Valuta.Focus() : Exit Sub
+        ' Up to 1001 the euro amount is the currency amount too, as V_Euro_KeyPress sets it on Enter,
+        ' so the saves below do not stop on an empty V_Valuta.
+        If C_Valuta <= 1001 And IsNt(V_Valuta.Text) Then V_Valuta.Text = V_Euro.Text
         ' For accounts that do not use a badge, IdContoLeggi on the account and its linked account
         ' decides whether a contact is required; the combo text is cleared so a stale name is not
         ' taken as a choice.
@@ -66,10 +69,10 @@ Partial Friend Class I_GiroConto
         If DataDefinitivaLeggi(CDate(Iddate.Text)) Then
         Else
             MsgBox(S_WrongDate(), MsgBoxStyle.Critical) : Iddate.Focus() : Exit Sub
-
-            If Not DataDefinitivaProgetto(CDate(Iddate.Text), C_progetto_Debito) Then MsgBox(S_WrongDate(), MsgBoxStyle.Critical) : Iddate.Focus() : Exit Sub
-            If Not DataDefinitivaProgetto(CDate(Iddate.Text), C_progetto_Credito) Then MsgBox(S_WrongDate(), MsgBoxStyle.Critical) : Iddate.Focus() : Exit Sub
         End If
+
+        If Not DataDefinitivaProgetto(CDate(Iddate.Text), C_progetto_Debito) Then MsgBox(S_WrongDate(), MsgBoxStyle.Critical) : Iddate.Focus() : Exit Sub
+        If Not DataDefinitivaProgetto(CDate(Iddate.Text), C_progetto_Credito) Then MsgBox(S_WrongDate(), MsgBoxStyle.Critical) : Iddate.Focus() : Exit Sub
 
         If DataDefinitivaLeggi(CDate(Iddate.Text)) Then
         Else
@@ -122,7 +125,16 @@ L2:
             MsgBox(Err.Description)
             Resume L2
         End If
-
+        Exit Sub
+ErrGiroConto:
+        MsgBox(Err.Description)
+        Resume ChiudiGiroConto
+ChiudiGiroConto:
+        ' A save stopped half-way leaves its shared recordset open with the row pending.
+        On Error Resume Next
+        rrcd1.CancelUpdate()
+        rrcd4.CancelUpdate()
+        Close_rrcd()
     End Sub
     ''' <summary>
     ''' Contacts, date, amounts, currency, transaction numbers and badges are reset, but the
