@@ -107,7 +107,7 @@ Partial Friend Class I_GiroConto
       ' From here on, a failing lookup leaves the combo text unchanged instead of raising an
       ' error.
       On Error Resume Next
-      If Not IsNt(C_ContoCredito) Then DcCredito.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_ContoCredito)
+      If Not IsNt(C_ContoCredito) Then DcCredito.Text = CaricaValore("conti", If(Option10.Checked, "contoreport + ' ' + nomeconto", "nomeconto + ' ' + contoreport"), "idconto", C_ContoCredito)
    End Sub
 
 
@@ -298,6 +298,7 @@ Partial Friend Class I_GiroConto
 
       ' If the period check fails, the user goes back to the date and the project check below is
       ' skipped.
+      If Not IsDate(Iddate.Text) Then Iddate.Focus() : Exit Sub
       If DataDefinitivaLeggi(CDate(Iddate.Text)) = True Then
          'OK
       Else
