@@ -244,7 +244,7 @@ Err_Rit:
                 .Fields("idsede").Value = Sede_Passaggio
             End If
 
-            .Fields("idsedeamm").Value = C_SedeAmmDebito
+            .Fields("idsedeamm").Value = C_SedeAmmCredito
             .Fields("NumeroTransazioneTemp").Value = ""
             .Fields("DataTransazione").Value = Iddate.Text
             .Fields("DataFattura").Value = Iddate.Text
@@ -331,11 +331,11 @@ Err_Rit:
             .Fields("importoprelievi").Value = V_Valuta.Text
             .Fields("europrelievi").Value = V_Euro.Text
 
-            If .Fields("importodepositi").Value < 0 Or .Fields("eurodepositi").Value < 0 Then
-                .Fields("importoprelievi").Value = .Fields("importodepositi").Value * -1
-                .Fields("europrelievi").Value = .Fields("eurodepositi").Value * -1
-                .Fields("importodepositi").Value = 0
-                .Fields("eurodepositi").Value = 0
+            If .Fields("importoprelievi").Value < 0 Or .Fields("europrelievi").Value < 0 Then
+                .Fields("importodepositi").Value = .Fields("importoprelievi").Value * -1
+                .Fields("eurodepositi").Value = .Fields("europrelievi").Value * -1
+                .Fields("importoprelievi").Value = 0
+                .Fields("europrelievi").Value = 0
             End If
 
             .Fields("Ref_Nr").Value = ""
