@@ -90,7 +90,7 @@ Partial Friend Class I_GiroConto
 			CaricaCB(DataCombo4, sql, "nomesocietà", "idcontatto")
 			On Error Resume Next
 			On Error Resume Next
-			DataCombo4.Text = CaricaValore("contatti", "nomesocietà", "idcontatto", C_ContattoCredito)
+			DataCombo4.Text = CaricaValore("contatti", "NomeSocietà + ' ' + Badge", "idcontatto", C_ContattoCredito)
 		End If
 	End Sub
 	'UPGRADE_WARNING: L'evento DataCombo4.SelectionChangeCommitted può attivarsi quando il form viene caricato Fare clic per ulteriori informazioni: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="2EED02CB-5C0E-4DC1-AE94-4FAA3A30F51A"'
@@ -142,6 +142,8 @@ Partial Friend Class I_GiroConto
 					DcCredito.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_ContoCredito)
 				End If
 				DcCTransitorio.Focus()
+			Else
+				Close_rrcd()
 			End If
 		ElseIf Not IsNt(C_ContattoCredito) And IsNt(C_ContoCredito) Then
 			
