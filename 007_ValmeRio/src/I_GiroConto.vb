@@ -100,7 +100,7 @@ Partial Friend Class I_GiroConto
         ' handled.
         If eventArgs.KeyCode = System.Windows.Forms.Keys.Delete And eventArgs.Shift = 0 Then
             C_ContattoDebito = 0
-            DataCombo4.Text = ""
+            DataCombo2.Text = ""
             DCDebito.Focus()
         End If
         If eventArgs.KeyCode = System.Windows.Forms.Keys.F8 And eventArgs.Shift = 0 Then
@@ -169,6 +169,8 @@ Partial Friend Class I_GiroConto
                     DCDebito.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_ContoDebito)
                 End If
                 Descrizione.Focus()
+            Else
+                Close_rrcd()
             End If
         Else
 
