@@ -30,6 +30,7 @@ Partial Friend Class I_GiroContoCorr
         sql = "select * from " & NomeTabella & " where numerotransazione  = " & numeroTransazione.ToString(System.Globalization.CultureInfo.InvariantCulture) & " and idsede = " & Sede_Passaggio
 
         rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
+        Try
         With rrcd1
             ' Saving again with the same number and branch overwrites the existing row instead of
             ' adding a duplicate. The key fields are only set on a new row.
@@ -59,11 +60,11 @@ Partial Friend Class I_GiroContoCorr
             .Fields("importoprelievi").Value = V_Valuta.Text
             .Fields("europrelievi").Value = V_Euro.Text
 
-            If .Fields("importodepositi").Value < 0 Or .Fields("eurodepositi").Value < 0 Then
-                .Fields("importoprelievi").Value = .Fields("importodepositi").Value * -1
-                .Fields("europrelievi").Value = .Fields("eurodepositi").Value * -1
-                .Fields("importodepositi").Value = 0
-                .Fields("eurodepositi").Value = 0
+            If .Fields("importoprelievi").Value < 0 Or .Fields("europrelievi").Value < 0 Then
+                .Fields("importodepositi").Value = .Fields("importoprelievi").Value * -1
+                .Fields("eurodepositi").Value = .Fields("europrelievi").Value * -1
+                .Fields("importoprelievi").Value = 0
+                .Fields("europrelievi").Value = 0
             End If
 
             .Fields("Ref_Nr").Value = ""
@@ -92,6 +93,12 @@ Partial Friend Class I_GiroContoCorr
             .Update()
             .Close()
         End With
+        Finally
+            If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+                rrcd1.Close()
+            End If
+        End Try
     End Sub
 
 
