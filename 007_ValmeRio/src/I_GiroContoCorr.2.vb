@@ -111,7 +111,6 @@ Partial Friend Class I_GiroContoCorr
             sql = sql & vbCrLf & " or NomeSocietà + ' ' + Badge like '%" & Controlla_Likestringa(DataCombo2.Text) & "%' "
             sql = sql & vbCrLf & " ORDER BY NomeSocietà  + ' ' + Badge"
 
-            CaricaValoriControlli.CaricaCB(DataCombo4, sql, "nomesocietà", "idcontatto")
             CaricaValoriControlli.CaricaCB(DataCombo2, sql, "nomesocietà", "idcontatto")
 
 
@@ -152,6 +151,8 @@ Partial Friend Class I_GiroContoCorr
                     DCDebito.Text = CaricaValoriControlli.CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_ContoDebito)
                 End If
                 Descrizione.Focus()
+            Else
+                rrcd21.Close()
             End If
         Else
             On Error Resume Next
@@ -259,6 +260,8 @@ Partial Friend Class I_GiroContoCorr
                         DCDebito.Text = CaricaValoriControlli.CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_ContoDebito)
                     End If
                     Descrizione.Focus()
+                Else
+                    Close_rrcd()
                 End If
             Else
                 Close_rrcd()
