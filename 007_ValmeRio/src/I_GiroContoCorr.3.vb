@@ -52,6 +52,8 @@ Partial Class I_GiroContoCorr
                         DcCredito.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_ContoCredito)
                     End If
                     DcCTransitorio.Focus()
+                Else
+                    Close_rrcd()
                 End If
 
             ElseIf Not IsNt(C_ContattoCredito) And IsNt(C_ContoCredito) Then
