@@ -4,9 +4,9 @@ Partial Friend Class I_GiroContoCorr
 
     Private Sub Command1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command1.Click
 
-        ' With this setting any runtime error skips to the next statement, so the handler
-        ' continues rather than jumping to Err_label.
-        On Error Resume Next
+        ' With this setting any runtime error jumps to Err_label, which reports it and
+        ' closes the form.
+        On Error GoTo Err_label
 
         If Not IsDate(Iddate.Text) Then
 
