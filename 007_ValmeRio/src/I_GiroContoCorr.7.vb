@@ -272,6 +272,10 @@ Partial Friend Class I_GiroContoCorr
 ' Also reached on normal completion. A message appears only when Err holds a description.
 errori:
         If Err.Description <> "" Then MsgBox(Err.Description)
+        If rrcd4.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            If rrcd4.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
+            rrcd4.Close()
+        End If
     End Sub
 
 #End Region
