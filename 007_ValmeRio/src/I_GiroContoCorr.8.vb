@@ -287,9 +287,9 @@ Partial Friend Class I_GiroContoCorr
             Exit Sub
         End If
 
-        ' The open-period check uses the debit project C_progetto_Debito, not the receiving
-        ' project chosen here. Only this check shows the S_WrongDate message.
-        If Funzioni_datadefinitiva.DataDefinitivaProgetto(CDate(Iddate.Text), C_progetto_Debito) = False Then
+        ' The open-period check uses the receiving project C_progetto_Credito chosen
+        ' here. Only this check shows the S_WrongDate message.
+        If Funzioni_datadefinitiva.DataDefinitivaProgetto(CDate(Iddate.Text), C_progetto_Credito) = False Then
             MsgBox(S_WrongDate(), MsgBoxStyle.Critical)
             Iddate.Focus()
             Exit Sub
