@@ -135,10 +135,16 @@ Partial Friend Class I_GiroContoCorr
             rrcd4!importoprelievi = rrcd4!europrelievi
 
         End If
-        ' From here on, a failing Update does not stop the procedure. The counterpart row and the
-        ' schedule update still run.
+        ' If the Update of the credit row fails, the error is shown and the procedure stops before
+        ' the counterpart row and the schedule update.
         On Error Resume Next
         rrcd4.Update()
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            rrcd4.CancelUpdate()
+            Close_rrcd()
+            Exit Sub
+        End If
 
         Close_rrcd()
 
@@ -284,8 +290,8 @@ errgestione:
 
             End If
 
-            ' This row takes the admin office of the debit side, not the credit side.
-            rrcd1!idsedeamm = C_SedeAmmDebito
+            ' This row takes the admin office of the credit side.
+            rrcd1!idsedeamm = C_SedeAmmCredito
             rrcd1!NumeroTransazioneTemp = ""
             rrcd1!DataTransazione = Iddate.Text
             rrcd1!DataFattura = Iddate.Text
