@@ -155,6 +155,7 @@ Partial Friend Class I_GiroConto
 	Private Sub AggLgg_Debito()
 		Dim Rs As Recordset
         Dim myPn As Double
+        Dim ErroreGiroConto As String = ""
         Rs = New Recordset
 
 
@@ -164,16 +165,15 @@ Partial Friend Class I_GiroConto
             C_SedeCompetenzaDebito = Sede_progetto(C_progetto_Debito)
         End If
 
-        ' From here every error is skipped and execution carries on. A failed open or update does
-        ' not stop AggiornaScadenziari from running.
-        On Error Resume Next
+        ' From here any error stops the transfer, so a failed open or update does not reach
+        ' AggiornaScadenziari.
+        On Error GoTo ErrGiroConto
         ' One entry number is drawn before any row is written and is shared by both lines. It is
         ' what links them as one transfer.
         AggiornaProgressivoPrimaNota(myPn)
         Numerotransazione_S.Text = myPn
         Sede_Passaggio = Id_SedeGlobale
 
-        MsgBox(S_InfoRcdNr() & myPn)
         TblOutput = "select * from partitadoppia where idtransazione =0"
         ' This filter only serves to open an updatable keyset recordset for AddNew. Pessimistic
         ' locking holds each row until Cn_rcd1Update.
@@ -276,7 +276,7 @@ Partial Friend Class I_GiroConto
 
         rrcd4!idsedeamm = C_SedeAmmDebito
 
-        On Error Resume Next
+        On Error GoTo ErrGiroConto
         rrcd4!DValuta = 0
         rrcd4!AValuta = 0
 
@@ -397,6 +397,7 @@ Partial Friend Class I_GiroConto
         Cn_rcd1Update(rrcd4)
 
         rrcd4.Close()
+        MsgBox(S_InfoRcdNr() & myPn)
         Numerotransazione_S.Text = myPn
         P_AggiornaLoco(myPn, Id_SedeGlobale)
 
@@ -408,9 +409,17 @@ AggiornaScadenziariesci:
 
 
         Exit Sub
-        MsgBox(Err.Description)
+ErrGiroConto:
+        ErroreGiroConto = Err.Description
 
-        Resume Next
+        Resume ChiudiGiroConto
+ChiudiGiroConto:
+        On Error Resume Next
+        rrcd4.CancelUpdate()
+        rrcd4.Close()
+        ' The error goes on to Command1_Click, which shows it and writes no credit side.
+        On Error GoTo 0
+        Err.Raise(vbObjectError + 1, , ErroreGiroConto)
     End Sub
 	
 	
