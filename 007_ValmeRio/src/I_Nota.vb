@@ -307,7 +307,7 @@ Friend Class I_Nota
             Case Is = " V  - Vendite"
                 tipoiva = "V"
                 Label5.Text = "Cliente"
-            Case Is = "VR - Reso su Vendite"
+            Case Is = " VR - Reso su Vendite"
                 tipoiva = "VR"
                 Label5.Text = "Cliente"
 
@@ -344,7 +344,7 @@ Friend Class I_Nota
     Private Sub Command1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command1.Click
 
         ' The checks run in order, and the first missing value takes the focus.
-        If IsNt(Data.Text) Then
+        If IsNt(Data.Text) OrElse Not IsDate(Data.Text) Then
             Data.Focus() : Exit Sub
         ElseIf IsNt(C_Contatto) Then
             DataCombo2.Focus() : Exit Sub
@@ -428,6 +428,7 @@ Leggi_contatore_note:
                 .Fields("Contatore").Value = .Fields("Contatore").Value + 1
             Else
                 .AddNew()
+                .Fields("anno").Value = Year(CDate(Data.Text))
                 .Fields("Descrizione").Value = "Note di Debito "
                 .Fields("iddate").Value = Data.Text
 
@@ -649,7 +650,7 @@ errHCont:
             rrcd1.Fields("DataFattura").Value = Data.Text
             rrcd1.Fields("TraIva").Value = 1
             If tipoiva = "V" Then rrcd1.Fields("NumeroFattura").Value = NumeroNota.Text
-            If tipoiva <> "V" Then rrcd1.Fields("NumeroFattura").Value = Nr_Contatore_Reso
+            If tipoiva <> "V" Then rrcd1.Fields("NumeroFattura").Value = NumeroNota.Text
         End With
         rrcd1.Update()
         With rrcd1
