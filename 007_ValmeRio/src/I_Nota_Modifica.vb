@@ -247,7 +247,7 @@ Partial Class I_Nota_Modifica
 			If CheckClng Then
 				Cursor = Cursors.Default
 				C_SedeT = Sede_progetto(C_Progetto)
-				C_SedeT = Sede_progetto(Id_Progetto)
+				C_SedeT = Sede_progetto(C_Progetto)
 				CheckClng = Not IsNothing.IsNt(C_SedeT)
 				If CheckClng Then
 					ComboSede.Text = CaricaValore("elencosedi", "città", "idsede", C_SedeT)
@@ -698,7 +698,7 @@ UscitaErrore:
             .Fields("idsede").Value = C_SedeT
             .Fields("idprogetto").Value = C_Progetto
             .Fields("idconto").Value = c_conto1
-            .Fields("Importo").Value = PrezzoUnitario.Text
+            .Fields("PrezzoUnitario").Value = PrezzoUnitario.Text
             .Update()
             .Close()
         End With
