@@ -162,6 +162,10 @@ Friend Class I_Nota_ModificaModifica
 
 	Private Sub DataGrid1_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataGrid1.DoubleClick
         On Error Resume Next
+        If DataGrid1.CurrentRow Is Nothing Then
+            Command2.Enabled = False
+            Exit Sub
+        End If
         Me.Cursor = Cursors.WaitCursor
 
         Id_Nota = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells.Item("NumeroNota").Value
