@@ -50,12 +50,10 @@ Partial Friend Class I_PD
                 MsgBox(S_WrongDate(), MsgBoxStyle.Critical)
                 Data.Focus()
             Else
+                ' Data_report starts as a copy of Data unless a different valid date was entered.
                 If IsDate(Data_report.Text) = False Or CDate(Data_report.Text) = CDate(Today) Then
                     Data_report.Text = Data.Text
                 End If
-
-                ' Data_report always starts as a copy of Data.
-                Data_report.Text = Data.Text
 
                 With Data_report
                     .Select(0, Len(.Text))
@@ -259,7 +257,7 @@ Partial Friend Class I_PD
         PD_Val = DcValute.SelectedValue
         DcValute.Text = DcValute.GetItemText(DcValute.SelectedItem)
         ' The chosen currency is also written to this PC's TempLgg table. On any error the amount
-        ' fields stay disabled and nothing is reported.
+        ' fields stay disabled and the error is shown.
         cn.Execute("update TempLgg" & NomePc & " set idValuta = " & PD_Val)
         If Not IsNothing.IsNt(PD_Val) Then
             Eurodepositi.Enabled = True
@@ -269,6 +267,7 @@ Partial Friend Class I_PD
         Exit Sub
 
 Errore:
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
         Exit Sub
     End Sub
 
