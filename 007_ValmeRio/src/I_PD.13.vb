@@ -213,7 +213,17 @@ Partial Friend Class I_PD
         If IsNothing.IsNt(NumeroFattura.Text) = False Then rrcd1.Fields("NumerofatturaAcquisto").Value = NumeroFattura.Text
 
         If F_UsaBadge(IdConto) = True Then rrcd1.Fields("Badge").Value = N_Badge
+        On Error Resume Next
+        Err.Clear()
         rrcd1.Update()
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            SalvaInTxtComando(TblInput)
+            Errore = True
+            rrcd1.CancelUpdate()
+            rrcd1.Close()
+            Exit Sub
+        End If
         ' Errors while closing and in the steps that follow are ignored.
         On Error Resume Next
         rrcd1.Close()
