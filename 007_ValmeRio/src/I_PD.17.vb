@@ -237,7 +237,6 @@ Partial Friend Class I_PD
         TblInput = TblInput & ")  " & Stringa
         TblInput = TblInput & " ORDER BY  NomeConto"
 
-        TblInput = StringaBancaLoco(PD_SedeCom, 0)
         CaricaCB(AEDCBItem, TblInput, "nomeconto", "idconto")
         If Not IsDBNull(PD_Ccassa) Then AEDCBItem.Text = CaricaValore("conti", "nomeconto", "idConto", PD_Ccassa)
     End Sub
