@@ -137,7 +137,7 @@ Partial Friend Class I_PD
         ' From here to the end of the method, a failing lookup is skipped and the combo keeps
         ' whatever text it had.
         On Error Resume Next
-        SADCBItem.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", PD_ContoCp)
+        SADCBItem.Text = CaricaValore("conti", If(SAOption10.Checked, "contoreport + ' ' + nomeconto", "nomeconto + ' ' + contoreport"), "idconto", PD_ContoCp)
 
 
     End Sub
