@@ -141,6 +141,7 @@ Partial Friend Class I_PD
         If IsDate(SAData.Text) = False Then
             MsgBox(S_WrongDate(), MsgBoxStyle.Critical)
             SAData.Focus()
+            Exit Sub
         End If
 
         ' If DataDefinitivaLeggi returns False, focus goes back to the movement date and the
