@@ -159,34 +159,46 @@ Partial Friend Class I_PD
 
         'GENERICI ID/PD
         CaricaIDP_Conti()
+        If Err.Number <> 0 Then TP1Done = False
         'Carica SL
 
         SICaricaDcBitem()
+        If Err.Number <> 0 Then TP1Done = False
         SICPrepara_inserimento()
+        If Err.Number <> 0 Then TP1Done = False
 
 
         'carica ICP
         ICPPrepara_inserimento()
+        If Err.Number <> 0 Then TP1Done = False
         ICPCaricaDcBitem()
+        If Err.Number <> 0 Then TP1Done = False
         'apertura cdprogetto
 
         CaricaCB(SIDcProgetto, "SELECT ID, titolobreve,Description, Type, Number FROM progetti  where chiuso=0 or chiuso is null  ORDER BY Titolobreve", "TitoloBreve", "id")
+        If Err.Number <> 0 Then TP1Done = False
 
         'apertura cdsede
         CaricaCB(SIDcSedeAmm, "Select * FROM elencosedi order by città", "Città", "idsede")
+        If Err.Number <> 0 Then TP1Done = False
         CaricaCB(SIDcSede, "Select * FROM elencosedi order by città", "Città", "idsede")
+        If Err.Number <> 0 Then TP1Done = False
 
         'apertura cdValuta
         sql = StringaDcValute()
+        If Err.Number <> 0 Then TP1Done = False
         CaricaCB(ICPDValuta, sql, "descrizione", "id")
+        If Err.Number <> 0 Then TP1Done = False
 
         'apertura cdCpcontatti
         sql = "SELECT  IdContatto, NomeSocietà + ' ' + Badge as NomeSocieta  FROM contatti"
         sql &= vbCrLf & " ORDER BY NomeSocietà  + ' ' + Badge"
 
         CaricaCB(SIDcContatto, sql, "NomeSocieta", "IdContatto")
+        If Err.Number <> 0 Then TP1Done = False
 
         ScdPrepara_inserimento()
+        If Err.Number <> 0 Then TP1Done = False
 
         If IsNt(SIData.Text) Then SIData.Text = Today
         If IsNt(SIData_report.Text) Then SIData_report.Text = Today
