@@ -248,6 +248,7 @@ Partial Class I_PD
 
         Errore = False
         ScdAggiorna()
+        If Errore Then Exit Sub
         LastNrPn.Text = ScdNr_record.Text
         ScdPrepara_inserimento()
         Me.Cursor = Cursors.Default
