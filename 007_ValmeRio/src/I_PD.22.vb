@@ -13,12 +13,14 @@ Partial Friend Class I_PD
 			MsgBox(S_WrongDate, MsgBoxStyle.Critical)
 			SAData.Focus()
 			ApriDbSede.Errore = True
+			Exit Sub
 		End If
 		
 		If Not IsDate(SAData_report.Text) Then
 			MsgBox(S_WrongDate, MsgBoxStyle.Critical)
 			SAData_report.Focus()
 			ApriDbSede.Errore = True
+			Exit Sub
 		End If
 		
 		If IsNt(PD_SedeCom) Then
@@ -150,9 +152,8 @@ Partial Friend Class I_PD
 		rrcd4.Fields("DValuta").Value = rrcd4.Fields("importodepositi").Value * 0
         rrcd4.Fields("AValuta").Value = rrcd4.Fields("importoprelievi").Value * 0
 
-		' From here on a failing statement does not jump to ErrorHandler; execution continues with
-		' the next line.
-		On Error Resume Next
+		' From here on a failing statement jumps to ErrorHandler.
+		On Error GoTo ErrorHandler
 		Dim Cambio As Double
         ' Cambio is read once here and reused for the credit row, so both rows share the same
         ' report rate. For example, with Cambio 0.5, importodepositi 100 gives Darerendiconto 50,
@@ -260,11 +261,16 @@ Partial Friend Class I_PD
         End If
         Call ScdPrepara_inserimento()
 		Exit Sub
-' The message is shown and execution resumes at the next statement, so one error does not stop the
-' posting.
+' The message is shown, any pending row is cancelled, the recordset is closed and the posting
+' stops.
 ErrorHandler: 
 		MsgBox(Err.Description)
-		Resume Next
+		ApriDbSede.Errore = True
+		If rrcd4.State <> ADODB.ObjectStateEnum.adStateClosed Then
+			If rrcd4.EditMode = ADODB.EditModeEnum.adEditAdd Then rrcd4.CancelUpdate()
+			rrcd4.Close()
+		End If
+		Exit Sub
 	End Sub
 	
 	Private Sub ScdNumeroFattura_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ScdNumeroFattura.Enter
