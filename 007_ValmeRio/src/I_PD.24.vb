@@ -250,7 +250,11 @@ Partial Friend Class I_PD
                     sql = sql & vbCrLf & " or Contoreport like '%" & Controlla_Likestringa(SIDCBItem.Text) & "%' "
                     sql = sql & vbCrLf & " or conti.NomeConto+ ' ' +  conti.contoreport like '%" & Controlla_Likestringa(SIDCBItem.Text) & "%' )"
 
-                    sql = sql & vbCrLf & " ORDER BY NomeConto + ' ' + ContoReport"
+                    If SAOption10.Checked = False Then
+                        sql = sql & vbCrLf & " ORDER BY NomeConto + ' ' + ContoReport"
+                    Else
+                        sql = sql & vbCrLf & " ORDER BY ContoReport + ' ' + NomeConto"
+                    End If
 					
 					
 					CaricaCB(SIDCBItem, sql, "NomeConto", "idconto")
