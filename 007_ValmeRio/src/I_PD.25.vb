@@ -98,10 +98,10 @@ Partial Friend Class I_PD
         If IsDate(SIData.Text) = False Then
             MsgBox(S_WrongDate(), MsgBoxStyle.Critical)
             SIData.Focus()
+            Exit Sub
         End If
         '~~ data precedente non valida
         If IsDate(SIData_report.Text) = False Or (CDate(SIData_report.Text) = CDate(CStr(VB.DateAndTime.Today))) Then SIData_report.Text = SIData.Text
-        SIData_report.Text = SIData.Text
         With SIData_report
             .Select(0, Len(.Text))
         End With
