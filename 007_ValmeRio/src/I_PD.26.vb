@@ -38,6 +38,7 @@ Partial Friend Class I_PD
                     MsgBox(S_WrongDate(), MsgBoxStyle.Critical)
                     SIData.Focus()
                     Errore = True
+                    Exit Sub
                 End If
                 If Not IsDate(SIData_report.Text) Then
                     MsgBox(S_WrongDate(), MsgBoxStyle.Critical)
@@ -158,7 +159,7 @@ Partial Friend Class I_PD
 
     Private Sub ICPAccountE_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ICPAccountE.DoubleClick
 
-        If Not IsNt(ICPAccount.Text) And Not IsNt(PD_Val) Then
+        If Not IsNt(ICPAccount.Text) And Not IsNt(PD_Val) And IsDate(SIData_report.Text) Then
             ICPAccountE.Text = FormatNumber(F_CambioInforEuro(CDbl(ICPAccount.Text) + 0, CDate(SIData_report.Text), ICPDValuta.Text), 2)
         End If
 
