@@ -151,7 +151,7 @@ Partial Friend Class I_PD
         ' back to a date field.
         If Not IsDate(SIData.Text) Then
             MsgBox(S_WrongDate(), MsgBoxStyle.Critical)
-            Data.Focus()
+            SIData.Focus()
             Exit Sub
         End If
 
