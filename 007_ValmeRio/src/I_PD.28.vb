@@ -396,7 +396,7 @@ Partial Friend Class I_PD
                     GCDcContatto2.Text = CaricaValore("contatti", "NomeSocietà + ' ' + Badge", "idcontatto", PD_ContattoD)
                 End If
                 If Not IsNt(PD_BadgeD) Then
-                    GCDcContatto2.Text = CaricaLikeValore("contatti", "NomeSocietà + ' ' + Badge", "badge", P_Badge)
+                    GCDcContatto2.Text = CaricaLikeValore("contatti", "NomeSocietà + ' ' + Badge", "badge", PD_BadgeD)
                 End If
                 With GCDcContatto2
                     .Select(0, Len(GCDcContatto2.Text))
