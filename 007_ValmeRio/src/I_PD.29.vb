@@ -208,7 +208,7 @@ Partial Friend Class I_PD
 		
 	End Sub
 	Private Sub GCV_Euro_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles GCV_Euro.Enter
-		If Not IsNothing.IsNt((GCV_Valuta)) Then
+		If IsNumeric(GCV_Valuta.Text) Then
 			' With GCCheck3 checked, the euro amount is typed by hand. Otherwise it is
 			' recalculated on every entry from the currency, the foreign amount and the entry
 			' date.
