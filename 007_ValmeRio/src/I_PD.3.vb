@@ -553,22 +553,22 @@ Partial Friend Class I_PD
         ' when unchecked, they come from the global office.
         If CheckLoco.Checked = True Then
 
-            ' IsDBNull is True only for a DBNull value. A zero left by BP24Command5 is not DBNull,
-            ' so it is kept.
-            If IsDBNull(PD_ProgR) = False Then
-                If IsDBNull(PD_SedeCom) = True Then
+            ' IsNt treats a zero left by BP24Command5 as unset, so the office is filled in
+            ' below.
+            If IsNt(PD_ProgR) = False Then
+                If IsNt(PD_SedeCom) = True Then
                     PD_SedeCom = F_SedeProgetto(PD_ProgR)
                 End If
-                If IsDBNull(PD_SedeAmm) = True Then
+                If IsNt(PD_SedeAmm) = True Then
                     PD_SedeAmm = PD_SedeCom
                 End If
 
             Else
 
-                If IsDBNull(PD_SedeCom) = True Then
+                If IsNt(PD_SedeCom) = True Then
                     PD_SedeCom = Id_SedeGlobale
                 End If
-                If IsDBNull(PD_SedeAmm) = True Then
+                If IsNt(PD_SedeAmm) = True Then
                     PD_SedeAmm = Id_SedeGlobale
                 End If
 
@@ -579,10 +579,10 @@ Partial Friend Class I_PD
             BP24_Stato = 1
 
 
-            If IsDBNull(PD_SedeCom) = True Then
+            If IsNt(PD_SedeCom) = True Then
                 PD_SedeCom = Id_SedeGlobale
             End If
-            If IsDBNull(PD_SedeAmm) = True Then
+            If IsNt(PD_SedeAmm) = True Then
                 PD_SedeAmm = Id_SedeGlobale
             End If
         End If
