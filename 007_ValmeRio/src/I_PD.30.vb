@@ -10,7 +10,7 @@ Partial Friend Class I_PD
         ' With a first project above 10000001, the office comes from the project and the
         ' administrative office defaults to the global one. Focus then skips past the office
         ' combo.
-        If Not IsNothing.IsNt(I_PD_Variabili.PD_ProgR) And I_PD_Variabili.PD_ProgRDiv > 10000001 Then
+        If Not IsNothing.IsNt(I_PD_Variabili.PD_ProgR) And I_PD_Variabili.PD_ProgR > 10000001 Then
             I_PD_Variabili.PD_SedeCom = Funzioni.Sede_progetto(I_PD_Variabili.PD_ProgR)
             If IsNothing.IsNt(I_PD_Variabili.PD_SedeAmm) Then I_PD_Variabili.PD_SedeAmm = Identificasede.Id_SedeGlobale
             GCDcSedeAmm.Text = CaricaValoriControlli.CaricaValore("elencosedi", "città", "idsede", I_PD_Variabili.PD_SedeAmm)
@@ -139,9 +139,9 @@ Partial Friend Class I_PD
     End Sub
 
     Private Sub GCCommand1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles GCCommand1.Click
-        ' With On Error Resume Next, a failing step does not stop the handler. Execution carries
-        ' on to the next statement.
-        On Error Resume Next
+        ' A failing step jumps to the error handler at the end, which shows the error and resets
+        ' the form.
+        On Error GoTo ErrGC
         If IsDate(IGCddate.Text) = False Then
             MsgBox(S_WrongDate, 16) : IGCddate.Focus()
             Exit Sub
@@ -160,7 +160,7 @@ Partial Friend Class I_PD
         If IsNothing.IsNt(I_PD_Variabili.PD_SedeAmmDiv) Then GCDcSedeAmm1.Focus() : Exit Sub
         If IsNothing.IsNt(I_PD_Variabili.PD_ContoAppoggio) Then GCDcCTransitorio.Focus() : Exit Sub
         If IsNothing.IsNt(I_PD_Variabili.PD_ContoD) Then GCDCDebito.Focus() : Exit Sub
-        If IsNothing.IsNt(I_PD_Variabili.PD_ContoCp) Then GCDCDebito.Focus() : Exit Sub
+        If IsNothing.IsNt(I_PD_Variabili.PD_ContoCp) Then GCDcCredito.Focus() : Exit Sub
         If IsNothing.IsNt(GCDescrizione.Text) Then GCDescrizione.Focus() : Exit Sub
         ' Both projects are checked against closed periods on the same date. Either one failing
         ' blocks the whole transfer, so no side is ever posted alone for this reason.
@@ -182,7 +182,7 @@ Partial Friend Class I_PD
         If ValutaIdeale.F_UsaBadge(I_PD_Variabili.PD_ContoD) = True Then
             If IsNothing.IsNt(I_PD_Variabili.PD_BadgeD) Then GCDcContatto2.Text = "" : GCDcContatto2.Focus() : Exit Sub
         End If
-        If ValutaIdeale.F_UsaBadge(I_PD_Variabili.PD_ContoCp) = False Then
+        If ValutaIdeale.F_UsaBadge(I_PD_Variabili.PD_ContoCp) = True Then
             If IsNothing.IsNt(I_PD_Variabili.PD_BadgeC) Then GCDcContatto4.Text = "" : GCDcContatto4.Focus() : Exit Sub
         End If
         ' This is a second date gate after ControllaDate. DataDefinitivaLeggi must return True or
@@ -222,10 +222,12 @@ Partial Friend Class I_PD
         rrcd1.Close()
 ' After posting, the form is reset and focus returns to the date, ready for the next transfer.
 L0:
+        On Error Resume Next
         GCAzzera()
         I_PD_Adj.ViewTabPage9()
         IGCddate.Focus()
         Exit Sub
+ErrGC:
         MsgBox(Err.Description)
         Resume L0
     End Sub
