@@ -21,13 +21,17 @@ Partial Friend Class I_PD
 
         If Not IsNt(PD_Contatto) Then
             PD_IPDC_Irpef0 = FF_Irpef(PD_Contatto)
-            ' Irpef1 and Irpef2 are only overwritten when they differ from Irpef0. Otherwise they
-            ' keep whatever value they held before, and that value is what gets shown below.
+            ' Irpef1 and Irpef2 take the contact's accounts only when they differ from Irpef0.
+            ' Otherwise they are cleared, and that value is what gets shown below.
             If FF_Irpef(PD_Contatto) <> FF_IrpefReg(PD_Contatto) Then
                 PD_IPDC_Irpef1 = FF_IrpefReg(PD_Contatto)
+            Else
+                PD_IPDC_Irpef1 = Nothing
             End If
             If FF_Irpef(PD_Contatto) <> FF_IrpefCom(PD_Contatto) Then
                 PD_IPDC_Irpef2 = FF_IrpefCom(PD_Contatto)
+            Else
+                PD_IPDC_Irpef2 = Nothing
             End If
             'PD_IPDC_Irpef0
             BPDCIrpef0.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", PD_IPDC_Irpef0)
@@ -256,6 +260,7 @@ Partial Friend Class I_PD
                     .Select(0, Len(.Text))
                 End With
                 BPDataReport.Focus()
+                Exit Sub
             Else
                 BPDataReport.Text = s
             End If
@@ -325,10 +330,10 @@ Partial Friend Class I_PD
     Private Sub AlInps_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles AlInps.KeyPress
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
         If KeyAscii = 9 Then
-            If IsNt(QuotaInail.Text) Then
+            If IsNt(QuotaInps.Text) Then
                 ' The Tab path only fills in defaults and does not compute the total. Only Enter
                 ' recalculates TotaleInps.
-                QuotaInail.Text = 1
+                QuotaInps.Text = 1
             End If
             If IsNt(AlInps.Text) Then
                 AlInps.Text = 1
@@ -339,8 +344,8 @@ Partial Friend Class I_PD
         If KeyAscii = 13 Then
             eventArgs.Handled = True
             ' An empty rate becomes 1 before the total is worked out.
-            If IsNt(QuotaInail.Text) Then
-                QuotaInail.Text = 1
+            If IsNt(QuotaInps.Text) Then
+                QuotaInps.Text = 1
             End If
             If IsNt(AlInps.Text) Then
                 AlInps.Text = 1
