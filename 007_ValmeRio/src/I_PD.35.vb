@@ -118,16 +118,17 @@ Partial Friend Class I_PD
 		' written back with Update inside the loop.
 		sql = "Select * FROM " & Tabella_Buste
 		rrcd0.Open(sql, strc, 3, 2)
+		On Error GoTo ChiudiRrcd0
 		
 		If rrcd0.EOF Then
 		Else
 			rrcd0.MoveFirst()
 			' Each row's percentualeprogetto becomes its share of the gross pay: Eurodepositi ×
 			' 100 / gross. Example: 500 on a gross of 2000 gives 25. Rows are left unchanged while
-			' the gross field is empty.
+			' the gross field is empty or zero.
 			Do While Not rrcd0.EOF()
 				
-				If Not IsNothing.IsNt(BPEmolumentolordo.Text) Then
+				If Not IsNothing.IsNt(BPEmolumentolordo.Text) AndAlso CDbl(BPEmolumentolordo.Text) <> 0 Then
 					rrcd0.Fields("percentualeprogetto").Value = (rrcd0.Fields("Eurodepositi").Value * 100) / CDbl(BPEmolumentolordo.Text)
 					rrcd0.Update()
 				End If
@@ -138,6 +139,7 @@ Partial Friend Class I_PD
 		' rrcd0 is shared with the other Enter handlers and is reopened each time, so it must be
 		' closed here. ADO raises an error when Open is called on a recordset that is already
 		' open.
+		On Error GoTo 0
 		rrcd0.Close()
 		
 		' Runs only after every row has been rewritten and the recordset closed.
@@ -147,6 +149,12 @@ Partial Friend Class I_PD
 		' is ignored, but a database error above still stops the handler.
 		On Error Resume Next 
 		BTRidimensiona(BPDataGrid1)
+		Exit Sub
+ChiudiRrcd0:
+		Dim erroreRrcd0 As Exception = Err.GetException()
+		If rrcd0.EditMode <> 0 Then rrcd0.CancelUpdate()
+		rrcd0.Close()
+		Throw erroreRrcd0
 		
 	End Sub
 	
@@ -234,15 +242,17 @@ Partial Friend Class I_PD
 		
 		If rrcd0.EOF Then
 		Else
+			On Error GoTo ChiudiRrcd0
 			rrcd0.MoveFirst()
 			Do While Not rrcd0.EOF()
-				If Not IsNothing.IsNt(BPEmolumentolordo.Text) Then
+				If Not IsNothing.IsNt(BPEmolumentolordo.Text) AndAlso CDbl(BPEmolumentolordo.Text) <> 0 Then
 					rrcd0.Fields("percentualeprogetto").Value = (rrcd0.Fields("Eurodepositi").Value * 100) / CDbl(BPEmolumentolordo.Text)
 					rrcd0.Update()
 				End If
 				rrcd0.MoveNext()
 			Loop 
 		End If
+		On Error GoTo 0
 		
 		rrcd0.Close()
 		
@@ -255,6 +265,12 @@ Partial Friend Class I_PD
 			.SelectionStart = 0
 			.SelectionLength = Len(.Text)
 		End With
+		Exit Sub
+ChiudiRrcd0:
+		Dim erroreRrcd0 As Exception = Err.GetException()
+		If rrcd0.EditMode <> 0 Then rrcd0.CancelUpdate()
+		rrcd0.Close()
+		Throw erroreRrcd0
 	End Sub
 	
 	Private Sub BPInpsDipendente_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles BPInpsDipendente.KeyPress
