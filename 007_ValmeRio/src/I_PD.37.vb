@@ -328,7 +328,7 @@ Partial Friend Class I_PD
 
 
         If Not IsNothing.IsNt(BPDataGrid1.Rows(BPDataGrid1.CurrentRow.Index).Cells.Item("Eurodepositi").Value) Then
-            Eurodepositi.Text = FormatNumber(BPDataGrid1.Rows(BPDataGrid1.CurrentRow.Index).Cells.Item("Eurodepositi").Value, 2)
+            BPEurodepositi.Text = FormatNumber(BPDataGrid1.Rows(BPDataGrid1.CurrentRow.Index).Cells.Item("Eurodepositi").Value, 2)
         End If
 
         If Not IsNothing.IsNt(BPDataGrid1.Rows(BPDataGrid1.CurrentRow.Index).Cells.Item("Description").Value) Then
@@ -339,7 +339,7 @@ Partial Friend Class I_PD
             BPRef_Nr.Text = BPDataGrid1.Rows(BPDataGrid1.CurrentRow.Index).Cells.Item("Ref_Nr").Value
         End If
 
-        If Not IsNothing.IsNt(BPDataGrid1.Rows(BPDataGrid1.CurrentRow.Index).Cells.Item("Ref_Nr").Value) Then
+        If Not IsNothing.IsNt(BPDataGrid1.Rows(BPDataGrid1.CurrentRow.Index).Cells.Item("NrRes").Value) Then
             BPNrRes.Text = BPDataGrid1.Rows(BPDataGrid1.CurrentRow.Index).Cells.Item("NrRes").Value
         End If
 
