@@ -51,14 +51,14 @@ Partial Friend Class I_PD
         ' Eight withholding entries are summed into BPIrpefNetta, with each step rounded to two
         ' decimals by FormatNumber. Negative entries lower the total: 300,00 + (-20,50) = 279,50.
         BPIrpefNetta.Text = "0,00"
-        If IsNothing.IsNt(BPImpIrpef7.Text) = True Then BPImpIrpef7.Text = "0,00"
-        If IsNothing.IsNt(BPImpIrpef6.Text) = True Then BPImpIrpef6.Text = "0,00"
-        If IsNothing.IsNt(BPImpIrpef5.Text) = True Then BPImpIrpef5.Text = "0,00"
-        If IsNothing.IsNt(BPImpIrpef4.Text) = True Then BPImpIrpef4.Text = "0,00"
-        If IsNothing.IsNt(BPImpIrpef3.Text) = True Then BPImpIrpef3.Text = "0,00"
-        If IsNothing.IsNt(BPImpIrpef2.Text) = True Then BPImpIrpef2.Text = "0,00"
-        If IsNothing.IsNt(BPImpIrpef1.Text) = True Then BPImpIrpef1.Text = "0,00"
-        If IsNothing.IsNt(BPImpIrpef0.Text) = True Then BPImpIrpef0.Text = "0,00"
+        If IsNumeric(BPImpIrpef7.Text) = False Then BPImpIrpef7.Text = "0,00"
+        If IsNumeric(BPImpIrpef6.Text) = False Then BPImpIrpef6.Text = "0,00"
+        If IsNumeric(BPImpIrpef5.Text) = False Then BPImpIrpef5.Text = "0,00"
+        If IsNumeric(BPImpIrpef4.Text) = False Then BPImpIrpef4.Text = "0,00"
+        If IsNumeric(BPImpIrpef3.Text) = False Then BPImpIrpef3.Text = "0,00"
+        If IsNumeric(BPImpIrpef2.Text) = False Then BPImpIrpef2.Text = "0,00"
+        If IsNumeric(BPImpIrpef1.Text) = False Then BPImpIrpef1.Text = "0,00"
+        If IsNumeric(BPImpIrpef0.Text) = False Then BPImpIrpef0.Text = "0,00"
 
 
         BPIrpefNetta.Text = FormatNumber(CDbl(BPIrpefNetta.Text) + CDbl(Val(0)) + (CDbl(BPImpIrpef0.Text) + 0), 2)
@@ -146,8 +146,8 @@ Partial Friend Class I_PD
             sql = "Select * FROM " & Tabella_Buste & " where idautonumber=" & BP_idBustaDett
             rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, _
                                 ADODB.LockTypeEnum.adLockPessimistic)
-            ' If no row has this id, the error goes to the handler, which shows it and resumes at
-            ' the next statement.
+            ' If no row has this id, the error goes to the handler, which shows it and abandons
+            ' the save.
             rrcd1.MoveFirst()
         Else
             sql = "Select * FROM " & Tabella_Buste
@@ -190,12 +190,16 @@ Partial Friend Class I_PD
 
         Exit Sub
 
-' The handler shows the message and resumes after the failing statement, so the remaining fields
-' and the Update still run.
+' The handler shows the message, discards any pending change and closes the recordset without
+' saving.
 errore:
 
         MsgBox(Err.Description)
-        Resume Next
+        Resume annulla
+annulla:
+        On Error Resume Next
+        rrcd1.CancelUpdate()
+        rrcd1.Close()
 
     End Sub
 
@@ -208,7 +212,7 @@ errore:
 
         Dim _rrcd1 As ADODB.Recordset
 
-        On Error Resume Next
+        On Error GoTo errore
 
 
         sql = "select * FROM BustePagaIrpef" & NomePc & " where idautonumber = " & i + 1
@@ -340,8 +344,7 @@ errore:
                         _rrcd1.Fields("ImportoAvere").Value = 0
                 End Select
         End Select
-        ' Errors up to this point are skipped silently. Only the Close is reported through the
-        ' handler.
+        ' Any error is reported through the handler, and the row is then not saved.
         _rrcd1.Update()
         On Error GoTo errore
         _rrcd1.Close()
@@ -350,7 +353,12 @@ errore:
 errore:
 
         MsgBox(Err.Description)
-        Resume Next
+        Resume annulla
+annulla:
+        On Error Resume Next
+        _rrcd1.CancelUpdate()
+        _rrcd1.Close()
+        _rrcd1 = Nothing
 
     End Sub
 
