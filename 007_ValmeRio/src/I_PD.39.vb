@@ -287,8 +287,7 @@ Partial Friend Class I_PD
             cn1.Open("", "", "")
             ' Only the grid's current row is deleted, matched by its IdAutonumber.
             Stringa_elimina = "delete  from " & Tabella_Percipienti & " where idautonumber =" & RADataGrid1.Rows.Item(RADataGrid1.CurrentRow.Index).Cells("IdAutonumber").Value
-            cn1.Execute(Stringa_elimina)
-            cn1.Close()
+            EseguiEChiudi(cn1, Stringa_elimina)
             cn1 = Nothing
 
             ' After the delete, errors while refreshing the detail and totals are ignored so the
@@ -300,6 +299,14 @@ Partial Friend Class I_PD
             RADcBItem.Enabled = True
             RADcBItem.focus()
         End If
+    End Sub
+
+    Private Sub EseguiEChiudi(ByVal cn1 As Connection, ByVal Stringa As String)
+        Try
+            cn1.Execute(Stringa)
+        Finally
+            cn1.Close()
+        End Try
     End Sub
 
     Private Sub RADataPercipienti_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles RADataPercipienti.Enter
