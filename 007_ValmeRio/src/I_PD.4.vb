@@ -426,6 +426,7 @@ Partial Friend Class I_PD
 
     End Sub
     Private Sub I_PD_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
+        On Error GoTo ErrGest
         Id_DataEsercizio = F_DataEsercizio()
         Id_DataBilancio = F_DataBilancio()
         With TabControl2
