@@ -415,6 +415,7 @@ Partial Class I_PD
     End Sub
 
     Private Sub RASalvaDett()
+        On Error GoTo RASalvaDettErr
 
         If IsNt(PD_IdPerDett) = False Then
 
@@ -477,7 +478,15 @@ Partial Class I_PD
 
         RARidimensionaDett()
         RATotale_Percipienti()
+        Exit Sub
 
+RASalvaDettErr:
+        Dim ex As Exception = Err.GetException()
+        If rrcd1.State <> ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        Throw ex
     End Sub
     Private Sub RATotale_Percipienti()
         On Error Resume Next
