@@ -33,7 +33,7 @@ Partial Friend Class I_PD
 
         If IsNt(PD_SedeAmm) Or IsNt(PD_ProgR) Then GoTo ErrDiProgr
 
-        If Not ControllaDate(CDate(RADataPercipienti.Text), CDate(RADataReport.Text), PD_ProgR, Id_SedeGlobale) Then
+        If Not IsDate(RADataReport.Text) OrElse Not ControllaDate(CDate(RADataPercipienti.Text), CDate(RADataReport.Text), PD_ProgR, Id_SedeGlobale) Then
             MsgBox(S_WrongDate)
             RADataPercipienti.Focus()
             PD_Errore_Dati = True
@@ -324,7 +324,7 @@ ErrDiProgr:
             Exit Sub
         End If
         If IsNt(RALData_report.Text) Then
-            RALData.Focus()
+            RALData_report.Focus()
             Exit Sub
         End If
         With RALDcProgetto
