@@ -288,7 +288,9 @@ Partial Friend Class I_PD
         RALDcContatto.Text = CaricaValoriControlli.CaricaValore("contatti", "nomesocietà", "idcontatto", PD_Contatto)
         testo = "Compenso "
         testo = Mid(testo & " " & RALDcContatto.Text, 1, 60)
-        RALDescription.Text = testo
+        If IsNothing.IsNt(RALDescription.Text) = True Then
+            RALDescription.Text = testo
+        End If
         With RALDescription
             RALDescription.Select(0, Len(RALDescription.Text))
         End With
