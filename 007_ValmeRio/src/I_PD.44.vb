@@ -108,7 +108,7 @@ Partial Friend Class I_PD
                 ' The net is recomputed the same way as in the amount field, so it follows
                 ' whichever of the two fields was committed last.
                 If IsNothing.IsNt(AVCAmountInEuro.Text) = False Then ACVNettoCambiato.Text = FormatNumber(AVCAmountInEuro.Text + 0, 2)
-                If IsNothing.IsNt(ACVBankcharges.Text) = False Then ACVNettoCambiato.Text = FormatNumber(AVCAmountInEuro.Text + 0 - (ACVBankcharges.Text + 0), 2)
+                If IsNothing.IsNt(AVCAmountInEuro.Text) = False AndAlso IsNothing.IsNt(ACVBankcharges.Text) = False Then ACVNettoCambiato.Text = FormatNumber(AVCAmountInEuro.Text + 0 - (ACVBankcharges.Text + 0), 2)
                 If IsNothing.IsNt(ACVBankcharges.Text) = True Then
                     ACVDcValuta.Focus()
                 Else
@@ -178,7 +178,7 @@ Partial Friend Class I_PD
                     ACVComboSede.Text = CaricaValore("elencosedi", "città", "idsede", PD_SedeCom)
                     If IsNothing.IsNt(PD_SedeAmm) = True Then
                         PD_SedeAmm = Id_SedeGlobale
-                        If IsNothing.IsNt(PD_SedeAmm) = True Then
+                        If IsNothing.IsNt(PD_SedeAmm) = False Then
                             ACVComboSedeAmm.Text = CaricaValore("elencosedi", "città", "idsede", PD_SedeAmm)
                         End If
                     End If
@@ -291,7 +291,6 @@ Partial Friend Class I_PD
             If IsNothing.IsNt(F_ContoInvii) = False Then sql = sql & " or conti.idconto = " & F_ContoInvii()
             sql = sql & ")  "
             sql = sql & vbCrLf & " ORDER BY  conti.NomeConto+ ' ' +  conti.contoreport "
-            sql = StringaBancaHq(1)
             CaricaCB(AVCDCBanCa1, sql, "NomeConto", "idconto")
 
             On Error Resume Next
