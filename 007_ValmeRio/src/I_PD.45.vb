@@ -348,7 +348,7 @@ Partial Friend Class I_PD
 
     Private Sub AVCCommand1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ACVCommand1.Click
         ' Until the On Error GoTo further down, a runtime error does not stop this method. The
-        ' failing statement is skipped and the following checks and save steps still run.
+        ' failing statement is skipped and the following checks still run.
         On Error Resume Next
         ' Saving is refused until the transfers account has been set.
         If IsNt(F_ContoTransfers) = True Then
@@ -381,6 +381,7 @@ Partial Friend Class I_PD
             ACVNettoCambiato.Text = FormatNumber((AVCAmountInEuro.Text + 0), 2)
         End If
         If IsNt(ACVBankcharges.Text) = False Then
+            ACVNettoCambiato.Text = ""
             ' Bank charges are subtracted when present, e.g. 1000.00 - 12.50 gives a net of
             ' 987.50.
             ACVNettoCambiato.Text = FormatNumber((AVCAmountInEuro.Text + 0) - (ACVBankcharges.Text + 0), 2)
@@ -436,6 +437,7 @@ Partial Friend Class I_PD
 
         End If
 
+        On Error GoTo Err_form
         AVCAggiorna_Lgg()
 
         ' The form is disabled again before the remaining posting steps. It is re-enabled only at
@@ -468,7 +470,7 @@ Partial Friend Class I_PD
             .Close()
         End With
 
-        ' From here on, an error shows its message and resumes at L0. The form is then re-enabled
+        ' From the posting steps on, an error shows its message and resumes at L0. The form is then re-enabled
         ' and reset whether or not the steps above succeeded.
         On Error GoTo Err_form
 L0:
