@@ -208,7 +208,7 @@ Partial Friend Class I_PD
                 End If
                 'controllo anche che sia congrua con la data del documento
                 '17/2/2011
-                If ControllaDate(CDate(BPLDatabusta.Text), CDate(BPLDatabusta.Text), PD_ProgR, 0) = False Then
+                If ControllaDate(CDate(BPLDatabusta.Text), CDate(BPLDataReport.Text), PD_ProgR, 0) = False Then
                     MsgBox(S_WrongDate, MsgBoxStyle.Critical)
                     BPLDatabusta.Focus()
                     Exit Sub
