@@ -377,7 +377,7 @@ Partial Friend Class I_PD
     ''' replaced by the account's IdGruppoCoge.
     ''' </summary>
     Private Sub BPLCaricaParametri()
-        If IsNt(PD_ContoSpese) Then Exit Sub
+        If IsNt(PD_ContoCp) Then Exit Sub
         TblInput = "Select * FROM Conti where idconto = "
         TblInput = TblInput & PD_ContoCp
         On Error GoTo Errore
