@@ -313,21 +313,21 @@ Partial Friend Class I_PD
             TRGrossTransferred.Text = "0,00"
         Else
             TRGrossTransferred.Text = FormatNumber(TRGrossTransferred.Text, 2)
-            ' A rate of exactly 1 on a currency other than 1001 is taken as not yet entered, and
-            ' the rate is derived as amount in currency over net, e.g. 1500 / 1000 = 1,500000.
-            If PD_Val <> 1001 And TRExcRate.Text + 0 = 1 Then
-                If Not IsNt(TRAmountInCurr.Text) And IsNumeric(TRNetTransferred.Text) Then
-                    TRExcRate.Text = FormatNumber(TRAmountInCurr.Text / TRNetTransferred.Text, 6)
-                End If
-
-            End If
-
             If IsNumeric(TRNetTransferred.Text) = False Then TRNetTransferred.Text = "0,00"
             If IsNumeric(TRTransfercharges.Text) = False Then TRTransfercharges.Text = "0,0000"
             ' Net is gross minus charges, e.g. 1.000,00 - 12,50 = 987,50; the Text values are
             ' converted with the current culture, which must use a comma for decimals to match the
             ' "0,00" literals.
             TRNetTransferred.Text = FormatNumber(TRGrossTransferred.Text - TRTransfercharges.Text, 2)
+
+            ' A rate of exactly 1 on a currency other than 1001 is taken as not yet entered, and
+            ' the rate is derived as amount in currency over net, e.g. 1500 / 1000 = 1,500000.
+            If PD_Val <> 1001 AndAlso TRExcRate.Text + 0 = 1 Then
+                If Not IsNt(TRAmountInCurr.Text) And IsNumeric(TRNetTransferred.Text) AndAlso CDbl(TRNetTransferred.Text) <> 0 Then
+                    TRExcRate.Text = FormatNumber(TRAmountInCurr.Text / TRNetTransferred.Text, 6)
+                End If
+
+            End If
 
         End If
 
@@ -378,7 +378,7 @@ Partial Friend Class I_PD
         TRNetTransferred.Text = TRGrossTransferred.Text - TRTransfercharges.Text + 0
         TRNetTransferred.Text = FormatNumber(TRGrossTransferred.Text - TRTransfercharges.Text, 2)
         ' Net in currency is amount in currency minus currency charges, e.g. 1500 - 30 = 1470,00.
-        TRNettoValuta.Text = FormatNumber(TRAmountInCurr.Text - TRTransfersChargeVal.Text, 2)
+        TRNettoValuta.Text = FormatNumber(TRAmountInCurr.Text - If(IsNumeric(TRTransfersChargeVal.Text), TRTransfersChargeVal.Text, "0"), 2)
         With TRNetTransferred
             .Select(0, Len(.Text))
         End With
