@@ -122,9 +122,9 @@ Partial Friend Class I_PD
 
 
     Private Sub TRCommand1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles TRCommand1.Click
-        ' Under Resume Next, a failing statement is skipped and execution continues. The checks
+        ' A failing statement reports its error and ends at EventExitSub. Otherwise the checks
         ' that jump to EventExitSub are the only way this handler stops before saving.
-        On Error Resume Next
+        On Error GoTo ErrorHandler
 
         If Not IsDate(TRIddate.Text) Then
             TRIddate.Focus()
@@ -175,7 +175,7 @@ Partial Friend Class I_PD
             TRGrossTransferred.Focus()
             GoTo EventExitSub
         End If
-        If Not IsNumeric(TRNetTransferred.Text) Then
+        If Not IsNumeric(TRNetTransferred.Text) OrElse Math.Round(CDbl(TRNetTransferred.Text), 2) = 0 Then
             MsgBox(S_NonCompleto)
             TRNetTransferred.Focus()
             GoTo EventExitSub
@@ -233,7 +233,7 @@ Partial Friend Class I_PD
             TRC_Bank = TRTransfersChargeVal.Text
         End If
 
-        TRC_Transferred = FormatNumber(TRAmountInCurr.Text - TRTransfersChargeVal.Text, 2)
+        TRC_Transferred = FormatNumber(Math.Round(CDbl(TRNetTransferred.Text), 2), 2)
 
         ' When gross and net base amounts are equal, no charge was taken. The full currency amount
         ' counts as received and the bank charge becomes 0, overriding the values set above.
@@ -283,6 +283,12 @@ EventExitSub:
         TRIddate.Focus()
         Close_rrcd()
         Exit Sub
+ErrorHandler:
+        Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
+        ' A link row left pending would keep Close_rrcd from closing rrcd1, and the next save from
+        ' opening it.
+        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed AndAlso rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
         Resume EventExitSub
     End Sub
 
