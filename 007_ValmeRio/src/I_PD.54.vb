@@ -30,7 +30,7 @@ Partial Friend Class I_PD
             ' For example, 990 / 495 = 2,000000.
             If PD_Val <> 1001 And TRPExcRate.Text + 0 = 1 Then
                 If Not IsNothing.IsNt(TRPAmountInCurr.Text) And IsNumeric(TRPNetTransferred.Text) Then
-                    TRPExcRate.Text = FormatNumber(TRPAmountInCurr.Text / TRPNetTransferred.Text, 6)
+                    TRPExcRate.Text = FormatNumber((TRPAmountInCurr.Text - If(IsNumeric(TRPTransfersChargeVal.Text), TRPTransfersChargeVal.Text, "0")) / TRPNetTransferred.Text, 6)
                 End If
             End If
 
@@ -207,9 +207,9 @@ Partial Friend Class I_PD
     End Sub
 
     Private Sub TRPCommand1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles TRPCommand1.Click
-        ' From here on a statement that raises an error is skipped and the next one runs. Only the
-        ' explicit checks below stop the posting.
-        On Error Resume Next
+        ' From here on a statement that raises an error stops the posting and the error is shown.
+        ' The explicit checks below also stop the posting.
+        On Error GoTo ErrPost
         ' A registration number of "-1" blocks posting with no message.
         If Not IsNothing.IsNt(TRPNumReg.Text) And TRPNumReg.Text = "-1" Then
             Exit Sub
@@ -282,7 +282,7 @@ Partial Friend Class I_PD
             TRPGrossTransferred.Focus()
             Exit Sub
         End If
-        If Not IsNumeric(TRPNetTransferred.Text) Then
+        If Not IsNumeric(TRPNetTransferred.Text) OrElse Math.Round(CDbl(TRPNetTransferred.Text), 2) = 0 Then
             MsgBox(S_NonCompleto(), 0 + 0)
             TRPNetTransferred.Focus()
             Exit Sub
@@ -313,7 +313,7 @@ Partial Friend Class I_PD
         Else
             TRC_Bank = TRPTransfersChargeVal.Text
         End If
-        TRC_Transferred = FormatNumber(TRPAmountInCurr.Text - TRPTransfersChargeVal.Text, 2)
+        TRC_Transferred = FormatNumber(Math.Round(CDbl(TRPNetTransferred.Text), 2), 2)
         ' When gross equals net there were no local charges, so the full foreign amount is
         ' recorded as received and the bank charge is zeroed.
         If TRPGrossTransferred.Text = Math.Round(CDbl(TRPNetTransferred.Text), 2) Then
@@ -321,7 +321,7 @@ Partial Friend Class I_PD
             TRC_Bank = 0
         End If
 
-        On Error Resume Next
+        On Error GoTo ErrPost
         ' The date is checked again right before posting, this time against the chosen project.
         If ControllaDate(TRPIddate.Text, TRPIddate.Text, PD_ProgR, Id_SedeGlobale) = False Then
             MsgBox(S_WrongDate(), 16)
@@ -341,6 +341,13 @@ Partial Friend Class I_PD
         ViewTabPage3()
         Me.Cursor = Cursors.Default
 		TRPIddate.Focus()
+		Exit Sub
+ErrPost:
+		Me.Cursor = Cursors.Default
+		MsgBox(Err.Description, 16)
+		' A row left pending in rrcd4 would keep it open, and the next posting from opening it.
+		If rrcd4.State <> ADODB.ObjectStateEnum.adStateClosed AndAlso rrcd4.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
+		Close_rrcd()
 	End Sub
 	
 	Private Sub TRPCommand1_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles TRPCommand1.Enter
