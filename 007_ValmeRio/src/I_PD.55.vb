@@ -245,7 +245,7 @@ Partial Friend Class I_PD
             sql = sql & vbCrLf & " where "
             sql = sql & vbCrLf & " Nomeconto like '%" & Controlla_Likestringa(DCCPartner.Text) & "%' "
             sql = sql & vbCrLf & " or ContoReport like '%" & Controlla_Likestringa(DCCPartner.Text) & "%' "
-            sql = sql & vbCrLf & " ORDER BY NomeSocietà  + ' ' + Badge"
+            sql = sql & vbCrLf & " ORDER BY  NomeConto + ' ' +  contoreport "
 
 
             CaricaCB(DCCPartner, sql, "NomeConto", "idconto")
@@ -319,7 +319,7 @@ Partial Friend Class I_PD
         ScdRef_Nr.Focus()
     End Sub
 
-    Private Sub GCCheck3_CausesValidationChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GCCheck3.CausesValidationChanged
+    Private Sub GCCheck3_CausesValidationChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GCCheck3.Click
         GCDcProgetto1.Focus()
     End Sub
 
@@ -377,7 +377,7 @@ Partial Friend Class I_PD
             If IsNothing.IsNt(PD_Contatto) = False Then
                 N_Badge = F_Badge(PD_Contatto)
                 If IsNothing.IsNt(PD_Contatto) = False Then
-                    If ValutaIdeale.F_UsaBadge(PD_ContoSpese) Then
+                    If ValutaIdeale.F_UsaBadge(TRPC_ContoTransfers) Then
                         N_Badge = F_Badge(PD_Contatto)
                     Else
                         N_Badge = ""
