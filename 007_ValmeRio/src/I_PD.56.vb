@@ -56,7 +56,7 @@ Partial Friend Class I_PD
 		' previous text and the remaining copies still run.
 		On Error Resume Next
 		RADcRitenuta.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", PD_ArrIrpef)
-		RALDCBItem2.Text = RALDCBItem2.Text
+		RALDCBItem2.Text = RADcRitenuta.Text
 		
 		INC_DCBItem_1.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", PD_Ccassa)
 		AEDCBItem.Text = INC_DCBItem_1.Text
@@ -328,9 +328,12 @@ Partial Friend Class I_PD
 			CaricaCB2(TRPDcSpese, sql, "NomeConto", "Idconto")
 			
 			On Error Resume Next
-			' The restored text is always in "nomeconto contoreport" order, even when RadioButton4
-			' lists entries as "contoreport nomeconto".
-			TRPDcSpese.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", PD_ContoSpese)
+			' The restored text uses the same column order as the listed entries.
+			If RadioButton4.Checked Then
+				TRPDcSpese.Text = CaricaValore("conti", "contoreport + ' ' + nomeconto", "idconto", PD_ContoSpese)
+			Else
+				TRPDcSpese.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", PD_ContoSpese)
+			End If
 		End If
 	End Sub
 End Class
