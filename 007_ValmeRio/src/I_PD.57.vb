@@ -263,7 +263,7 @@ Errore:
         ' too.
         On Error Resume Next
         ' Only the first currency returned is used when the lines carry several.
-        If Not IsDBNull(rrcd0.Fields("IdValuta").Value) Then
+        If Not rrcd0.EOF AndAlso Not IsDBNull(rrcd0.Fields("IdValuta").Value) Then
             PD_Val = rrcd0.Fields("IdValuta").Value
         Else
             PD_Val = 1001
