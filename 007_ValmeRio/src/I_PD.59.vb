@@ -258,8 +258,8 @@ Partial Friend Class I_PD
         Else
             newStringValue = ""
             newStringValue = BP24_DGBustaPaga.Rows(BP24PosDgv1).Cells(Psql).Value
-            ' Numeric text goes through Decimal and back to a string, so "007" is stored as "7".
-            If IsNumeric(newStringValue) Then newDecimalValue = CDec(newStringValue) : newStringValue = newDecimalValue
+            ' Numeric text, except in Ref_Nr and NrPr, goes through Decimal and back to a string, so "007" is stored as "7".
+            If IsNumeric(newStringValue) And Not Psql = "Ref_Nr" And Not Psql = "NrPr" Then newDecimalValue = CDec(newStringValue) : newStringValue = newDecimalValue
 
             If IsDBNull(newStringValue) Then
                 BP24_DGBustaPaga.Rows(BP24PosDgv1).Cells(Psql).Value = BP24_SalvaValore
