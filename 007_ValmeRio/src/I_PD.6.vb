@@ -32,7 +32,7 @@ Partial Friend Class I_PD
             SalvaValore = ""
             Exit Sub
         End If
-        If K Like "idContatto " Then
+        If K Like "idContatto" Then
             DataGrid2.Rows(PosDgv1).Cells(K).Value = SalvaValore
             SalvaValore = ""
             Exit Sub
@@ -69,7 +69,7 @@ Partial Friend Class I_PD
         ElseIf K Like "DataReport" Then
         ElseIf K Like "numerofatturaacquisto" Then
         ElseIf K Like "DataFattura" Then
-        ElseIf K Like "NrRes " Then
+        ElseIf K Like "NrRes" Then
         ElseIf K Like "Definito" Then
             PosDgv1 = 0
             Exit Sub
@@ -87,6 +87,7 @@ Partial Friend Class I_PD
         End If
 
 
+        On Error GoTo ErrSalva
         If K = "Quantita" Then
             S = DataGrid2.Rows(PosDgv1).Cells(K).Value
 
@@ -155,9 +156,9 @@ Partial Friend Class I_PD
 
         S = ""
         S = DataGrid2.Rows(PosDgv1).Cells(K).Value
-        ' A numeric entry is normalised through Double in the current culture, so "007" is saved
-        ' as "7" and "12,50" as "12,5" under a comma-decimal setting.
-        If IsNumeric(S) Then
+        ' A numeric entry in an amount column is normalised through Double in the current culture,
+        ' so "12,50" is saved as "12,5" under a comma-decimal setting.
+        If IsNumeric(S) And (K Like "ImportoDepositi" Or K Like "ImportoPrelievi" Or K Like "euroDepositi" Or K Like "euroPrelievi") Then
             Dim I4 As Double
             I4 = CDbl(S)
             S = CStr(I4)
@@ -250,9 +251,9 @@ Partial Friend Class I_PD
                 cn.Execute(sql)
             End If
         End If
-        ' From here on, an error in an Open or Update does not stop the method. The balance is
-        ' still recalculated at the end.
-        On Error Resume Next
+        ' From here on, an error in an Open or Update closes the recordset and restores the
+        ' previous value of the cell.
+        On Error GoTo ErrSalva
 
         If K Like "Description" Then
             Dim S5 As String
@@ -288,6 +289,7 @@ Partial Friend Class I_PD
             sql = "Update TempLgg" & NomePc & " Set "
             ' Single quotes are doubled so the invoice number stays a valid SQL string literal.
             sql = sql & vbCrLf & " NumeroFatturaAcquisto = '" & Replace(S5, "'", "''") & "'"
+            sql = sql & vbCrLf & " where  idTransazione=" & DataGrid2.Rows(PosDgv1).Cells("idTransazione").Value
             cn.Execute(sql)
         End If
         If K Like "NrPr" Then
@@ -324,6 +326,15 @@ Partial Friend Class I_PD
         ' the stored values.
         RidimensionaBasePD(DataGrid2)
         Calcola_balance()
+        SalvaValore = ""
+        Exit Sub
+ErrSalva:
+        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        If rrcd0.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd0.Close()
+        DataGrid2.Rows(PosDgv1).Cells(K).Value = SalvaValore
         SalvaValore = ""
     End Sub
     Private Sub DataGrid2_DataError(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewDataErrorEventArgs) Handles DataGrid2.DataError
