@@ -122,8 +122,8 @@ Partial Friend Class I_PD
 	Private Sub BP24Field_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles BP24Field.Leave
 		If IsNt(PD_SedeAmm) Then Exit Sub
 		
-        ' Both columns are rewritten, not just the admin site.
-        Cn.Execute("update TempLggBusta" & NomePc & " set idsedeCompetenza = " & PD_SedeCom)
+        ' Both columns are rewritten when a payslip site is set, not just the admin site.
+        If Not IsNt(PD_SedeCom) Then Cn.Execute("update TempLggBusta" & NomePc & " set idsedeCompetenza = " & PD_SedeCom)
 		Cn.Execute("update TempLggBusta" & NomePc & " set idsedeAmm = " & PD_SedeAmm)
 
 	End Sub
