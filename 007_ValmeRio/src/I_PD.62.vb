@@ -90,8 +90,8 @@ Partial Friend Class I_PD
         End If
 
         ' From here until the label is rearmed, failures in the recalculation, the temp-table
-        ' updates and the ledger inserts are passed over and execution continues.
-        On Error Resume Next
+        ' updates and the ledger inserts stop the posting and go to Interrompi.
+        On Error GoTo Interrompi
         BP24BAggiornaBLines()
         BP24Calcola_balance()
         If F_BP24CheckProgetto() = False Then
@@ -108,6 +108,7 @@ Partial Friend Class I_PD
         sql = sql & vbCrLf & "WHERE NOT EXISTS (SELECT IdConto FROM ContiBadge Where IdConto = TempLggBusta" & NomePc & ".IdConto)"
         cn.Execute(sql)
 
+        On Error Resume Next
         BP24_DGBustaPaga.Rows.Item(0).Selected = True
 
         If IsNothing.IsNt(BP24_DGBustaPaga.Rows.Count) Then
@@ -116,6 +117,7 @@ Partial Friend Class I_PD
             BP24PosDgv1 = 0
             BP24PosDgv1 = BP24_DGBustaPaga.CurrentRow.Index
         Else
+            On Error GoTo Interrompi
             If IsNothing.IsNt(Id_SedeGlobale) Then Call IdSedeGlobal()
             ' F is read after this call as the registration number, and it is stamped on every
             ' ledger and archive row of this entry.
@@ -139,14 +141,15 @@ Partial Friend Class I_PD
                 cn.Execute(sql)
             Else
                 Dim Iso As String = F_ValutaIso(PD_Val)
-                Dim TasCambio As Integer
-                ' CInt rounds at both steps, so the divisor has no fraction. A rate of 12345 gives
-                ' 123, and 100.00 becomes ROUND(100.00*10000/123,2) = 8130.08.
-                TasCambio = CInt(T_Cambio(Iso, BP24DataBusta.Text))
-                TasCambio = CInt(TasCambio / 100)
+                Dim TasCambio As Double
+                ' The rate keeps its fraction at both steps. T_Cambio gives the rate times
+                ' 1000000, so 1.2345 comes as 1234500, then 12345, and 100.00 becomes
+                ' ROUND(100.00*10000/12345,2) = 81.00.
+                TasCambio = CDbl(T_Cambio(Iso, BP24DataBusta.Text))
+                TasCambio = TasCambio / 100
                 sql = "UPDATE TempLggBusta" & NomePc
-                sql = sql & vbCrLf & " SET EuroDepositi=ROUND(ImportoDepositi*10000/" & TasCambio & ",2)"
-                sql = sql & vbCrLf & " , EuroPrelievi=ROUND(ImportoPrelievi*10000/" & TasCambio & ",2)"
+                sql = sql & vbCrLf & " SET EuroDepositi=ROUND(ImportoDepositi*10000/" & TasCambio.ToString(System.Globalization.CultureInfo.InvariantCulture) & ",2)"
+                sql = sql & vbCrLf & " , EuroPrelievi=ROUND(ImportoPrelievi*10000/" & TasCambio.ToString(System.Globalization.CultureInfo.InvariantCulture) & ",2)"
                 cn.Execute(sql)
             End If
 
@@ -505,6 +508,13 @@ Risposta:
         MsgBox(Err.Description)
         Call SalvaInTxtComando(sql)
         Resume Next
+        Resume NoRisposta
+Interrompi:
+        ' The posting stops here; the message and the last built SQL text are logged and the form
+        ' is reset.
+        MsgBox(Err.Description)
+        Call SalvaInTxtComando(sql)
+        On Error GoTo Risposta
         Resume NoRisposta
 
     End Sub
