@@ -10,6 +10,7 @@ Partial Friend Class I_PD
     Inherits System.Windows.Forms.Form
 
     Private Sub BP24Command3_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles BP24Command3.Click
+        If BP24_DGBustaPaga.CurrentRow Is Nothing Then Exit Sub
         If BP24_DGBustaPaga.Rows(BP24_DGBustaPaga.CurrentRow.Index).Cells("Ordine").Value <> 1 Then
             MsgBox("Si possono modificare solo le Budget Lines dell'emolumento !!!")
             Exit Sub
@@ -81,8 +82,9 @@ Partial Friend Class I_PD
             BP24Data.Focus()
             Exit Sub
         End If
-        If IsDate(BP24DataBusta.Text) = False Or BP24DataBusta.Text = Today Then BP24DataBusta.Text = BP24Data.Text
-        BP24DataBusta.Text = BP24Data.Text
+        If IsDate(BP24DataBusta.Text) = False Or BP24DataBusta.Text = Today Then
+            BP24DataBusta.Text = BP24Data.Text
+        End If
 
         With BP24DataBusta
             .SelectionStart = 0
