@@ -40,8 +40,8 @@ Partial Friend Class I_PD
             End If
 
 8200:
-            ' ERR_Renamed resumes at the next statement, so from here on a runtime error skips
-            ' only the failing line.
+            ' ERR_Renamed shows the error and resumes at the next statement; a failed SalvaPD sets
+            ' Errore, which stops the click before the entry fields are cleared.
             On Error GoTo ERR_Renamed
             If IsNumeric(saldoeuro.Text) Then
             Else
@@ -101,7 +101,9 @@ Partial Friend Class I_PD
                 PD_SedeCom = Sede_progetto(PD_ProgR)
                 ComboSede.Text = CaricaValore("elencosedi", "città", "idsede", PD_SedeCom)
             End If
+            Errore = False
             SalvaPD()
+            If Errore Then Cursor = System.Windows.Forms.Cursors.Default : Exit Sub
 8224:
             Cursor = System.Windows.Forms.Cursors.Default
             Check3.CheckState = System.Windows.Forms.CheckState.Unchecked
@@ -155,6 +157,7 @@ Partial Friend Class I_PD
 8530:
             Exit Sub
 ERR_Renamed:
+            MsgBox(Err.Description, vbCritical)
             Resume Next
 8600:
             Resume 8240
