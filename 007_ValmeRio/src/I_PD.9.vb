@@ -368,7 +368,8 @@ errore1:
 
         MsgBox(Err.Description)
         SalvaInTxtComando(sql)
-        Resume Next
+        Errore = True
+        Exit Sub
 
     End Sub
 
@@ -376,7 +377,7 @@ errore1:
     Private Sub Command3_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command3.Click
         'Cancella record in temporaneo
         If MsgBox(S_SicuroCancella(), MsgBoxStyle.YesNo Or MsgBoxStyle.Question) = MsgBoxResult.Yes Then
-            If IsNt(DataGrid2.Rows.Count) Then
+            If IsNt(DataGrid2.Rows.Count) OrElse DataGrid2.CurrentRow Is Nothing Then
                 Exit Sub
             End If
             On Error Resume Next
