@@ -453,6 +453,7 @@ Partial Friend Class I_PD
 					.Select(0, Len(.Text))
 				End With
 				INC_IdDate.Focus()
+				Exit Sub
 			ElseIf valida = True Then 
 				INC_IdDate.Text = Val_Data
 				INC_DcProgetto.Focus()
