@@ -192,6 +192,8 @@ L0:
         I_PD.ACVComboSedeAmm.Text = ""
         I_PD.ACVDcValuta.Text = ""
         I_PD.AVCDCBanca1.Text = ""
+        I_PD.ACVDcBanca2.Text = ""
+        I_PD.ACVDcSpese.Text = ""
         I_PD.ACVDcProgetto.Text = CaricaValoriControlli.CaricaValore("progetti", "titolobreve", "id", PD_ProgR)
         I_PD.ACVComboSede.Text = CaricaValoriControlli.CaricaValore("elencosedi", "città", "idsede", PD_SedeCom)
         I_PD.ACVComboSedeAmm.Text = CaricaValoriControlli.CaricaValore("elencosedi", "città", "idsede", PD_SedeAmm)
