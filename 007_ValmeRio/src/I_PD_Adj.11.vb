@@ -12,7 +12,6 @@ Partial Module I_PD_Adj
         I_PD_Fondi.IPR_DcSedeAmm.Text = CaricaValoriControlli.CaricaValore("elencosedi", "città", "idsede", PD_SedeAmm)
         I_PD_Fondi.IPR_DcSpese.Text = CaricaValoriControlli.CaricaValore("conti", "NomeConto + ' ' +contoreport", "idconto", PD_ContoSpeseC)
         I_PD_Fondi.IPR_DCBanca1.Text = CaricaValoriControlli.CaricaValore("conti", "NomeConto + ' ' +contoreport", "idconto", PD_ContoBancaC)
-        I_PD_Fondi.IPR_DcSpese.Text = CaricaValoriControlli.CaricaValore("conti", "NomeConto", "idconto", PD_ContoSpeseC)
         ' Every tab ends by showing the last journal entry number. Refresh repaints the label at
         ' once rather than waiting for the next paint.
         I_PD_Fondi.LastNrPn.Text = F_lastPn()
