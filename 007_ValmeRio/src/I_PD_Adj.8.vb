@@ -236,10 +236,10 @@ Partial Module I_PD_Adj
         ' bustepagairpef. Name and report code are joined under the alias nomeconto for display.
         sql = "select idconto,nomeconto + ' ' + contoreport as nomeconto FROM conti "
         sql += vbCrLf & " where "
-        sql += vbCrLf & " (conti.idgruppi like 'D.XI.%'"
+        sql += vbCrLf & " ((conti.idgruppi like 'D.XI.%'"
         sql += vbCrLf & " and "
         sql += vbCrLf & " conti.idmastro = 2)"
-        sql += vbCrLf & " or exists ( select idconto FROM bustepagairpef where bustepagairpef.idconto = conti.idconto)"
+        sql += vbCrLf & " or exists ( select idconto FROM bustepagairpef where bustepagairpef.idconto = conti.idconto))"
         sql += vbCrLf & " AND not conti.contoreport like '%.0' "
         sql += vbCrLf & " order by nomeconto + ' ' + contoreport"
 
