@@ -77,9 +77,9 @@ Partial Module I_PD_Adj
         ' These indexes follow the SELECT order (0 IDTransazione … 18 Definito, 20 Badge, 23
         ' Quantita), so reordering the query shifts every index below.
         DataGrid2.Columns(0).Visible = False
-        DataGrid2.Columns(1).HeaderText = "Conto"
+        DataGrid2.Columns(1).HeaderText = "Budget Item"
         DataGrid2.Columns(1).Width = 70
-        DataGrid2.Columns(2).HeaderText = "Budget Item"
+        DataGrid2.Columns(2).HeaderText = "Conto"
         DataGrid2.Columns(2).Width = 240
         DataGrid2.Columns(3).HeaderText = "Descrizione"
         DataGrid2.Columns(3).Width = 290
@@ -124,8 +124,10 @@ Partial Module I_PD_Adj
         Exit Sub
 
 errore_:
-        ' Any error jumps here and continues with the next statement after the failing one.
-        Resume Next
+        ' Any error jumps here, is reported to the user and ends the load.
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
+        If cs2 IsNot Nothing Then cs2.Close()
+        Exit Sub
 
     End Sub
 End Module
