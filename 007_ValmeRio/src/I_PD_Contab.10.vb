@@ -49,6 +49,7 @@ Partial Module I_PD_Contab
             .Fields("IdSedeAmm").Value = PD_SedeAmm
             .Fields("IdProgettoAdmin").Value = 0
         End With
+        On Error GoTo 0
         rrcd1.Update()
         ' Needs the first Update so the autonumber exists. Id is office times 10000000 plus
         ' autonumber; e.g. office 3, autonumber 45 gives 30000045. The second Update saves it.
