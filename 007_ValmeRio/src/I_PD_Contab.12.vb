@@ -14,6 +14,11 @@ Partial Module I_PD_Contab
         ' PD_SedeCom keeps its value.
         If IsNt(PD_ProgR) = False And PD_ProgR > 10000001 Then PD_SedeCom = Sede_progetto(PD_ProgR)
 
+        If Not IsNumeric(I_PD_Fondi.ACVNettoCambiato.Text) Then
+            MsgBox(S_NonCompleto, MsgBoxStyle.OkOnly)
+            Exit Sub
+        End If
+
         ' Both journal lines are stamped with this one transaction number.
         AggiornaProgressivoPrimaNota(Trans)
 
