@@ -50,6 +50,7 @@ Partial Module I_PD_Contab
             .Fields("IdSedeAmm").Value = PD_SedeAmm
             .Fields("IdProgettoAdmin").Value = 0
         End With
+        On Error GoTo 0
         rrcd1.Update()
         ' The id can only be built after the first Update has assigned IdAutonumber. For example,
         ' IdSede1 3 and autonumber 45 give 30000045, and the second Update saves it.
@@ -139,6 +140,7 @@ Partial Module I_PD_Contab
             .Fields("EtsLocked").Value = 0
             .Fields("DValuta").Value = 0
             .Fields("AValuta").Value = 0
+            On Error GoTo 0
             .Update()
 
         End With
