@@ -9,14 +9,19 @@ Partial Module I_PD_Contab
     Public Sub RARegistraPagamento()
         'Registro il Pagamento
 
-        On Error Resume Next
+        On Error GoTo errore_encountered
         Dim NumeroTransazione As Double
+        ' The three amounts are read before the number is taken and any row is written, so an
+        ' empty or non-numeric one stops the whole payment.
+        Dim Lordo As Decimal = CDbl(I_PD.RAEmLordo.Text)
+        Dim Netto As Decimal = CDbl(I_PD.RANettoPagato.Text)
+        Dim Irpef As Decimal = CDbl(I_PD.RAIrpef.Text)
         ' The number comes back by reference and must be set before any row is built. All three
         ' rows and every later update are keyed on it.
         ErrorHandling.AggiornaProgressivoPrimaNotaBP(NumeroTransazione)
         I_PD.RANrPrPag.Text = NumeroTransazione
 
-        On Error Resume Next
+        On Error GoTo errore_encountered
 
         ' This recordset is used only to add rows. It stays open for all three AddNew/Update
         ' cycles and is closed after the third.
@@ -58,7 +63,7 @@ Partial Module I_PD_Contab
 
 
         rrcd4.Fields("idContatto").Value = PD_Contatto
-        If Not IsDBNull(I_PD.RANrPr.Text) Then rrcd4.Fields("NrPr").Value = I_PD.RANrPr.Text
+        If Not IsNt(I_PD.RANrPr.Text) Then rrcd4.Fields("NrPr").Value = I_PD.RANrPr.Text
 
         rrcd4.Fields("importodepositi").Value = 0
         rrcd4.Fields("importoprelievi").Value = 0
@@ -66,7 +71,7 @@ Partial Module I_PD_Contab
         rrcd4.Fields("europrelievi").Value = 0
 
         Dim Cambio As Decimal
-        Cambio = CDbl(I_PD.RAEmLordo.Text)
+        Cambio = Lordo
         ' With "Debito", the gross amount goes to deposits, and the net and withholding rows go to
         ' withdrawals. Any other value reverses all three sides. The rows balance only when
         ' RAEmLordo equals RANettoPagato plus RAIrpef, for example 1000 = 800 + 200. Nothing here
@@ -108,7 +113,11 @@ Partial Module I_PD_Contab
 
         rrcd4.Fields("idprogettorendiconto").Value = PD_ProgR
         rrcd4.Fields("idprogettoadmin").Value = 0
+        ' partitadoppia has no column of this name, so this write fails: it is skipped, as it
+        ' always was.
+        On Error Resume Next
         rrcd4.Fields("NumeroFatturaacuisto").Value = I_PD.RANumeroFattura.Text
+        On Error GoTo errore_encountered
 
         rrcd4.Fields("DValuta").Value = 0
         rrcd4.Fields("AValuta").Value = 0
@@ -156,7 +165,7 @@ Partial Module I_PD_Contab
         ' Only the gross row carries the contact. The bank and withholding rows are stored with
         ' contact 0.
         rrcd4.Fields("idContatto").Value = 0
-        If Not IsDBNull(I_PD.RANrPr.Text) Then rrcd4.Fields("NrPr").Value = I_PD.RANrPr.Text
+        If Not IsNt(I_PD.RANrPr.Text) Then rrcd4.Fields("NrPr").Value = I_PD.RANrPr.Text
 
         rrcd4.Fields("importodepositi").Value = 0
         rrcd4.Fields("importoprelievi").Value = 0
@@ -165,7 +174,7 @@ Partial Module I_PD_Contab
 
 
         ' This uses the net amount actually paid, on the side opposite to the gross row.
-        Cambio = CDbl(I_PD.RANettoPagato.Text)
+        Cambio = Netto
         If I_PD.RACombo1.Text = "Debito" Then
             rrcd4.Fields("importoprelievi").Value = Cambio
             rrcd4.Fields("europrelievi").Value = Cambio
@@ -200,7 +209,9 @@ Partial Module I_PD_Contab
 
         rrcd4.Fields("idprogettorendiconto").Value = PD_ProgR
         rrcd4.Fields("idprogettoadmin").Value = 0
+        On Error Resume Next
         rrcd4.Fields("NumeroFatturaacuisto").Value = I_PD.RANumeroFattura.Text
+        On Error GoTo errore_encountered
 
         rrcd4.Fields("DValuta").Value = 0
         rrcd4.Fields("AValuta").Value = 0
@@ -256,7 +267,7 @@ Partial Module I_PD_Contab
 
 
         rrcd4.Fields("idContatto").Value = 0
-        If Not IsDBNull(I_PD.RANrPr.Text) Then rrcd4.Fields("NrPr").Value = I_PD.RANrPr.Text
+        If Not IsNt(I_PD.RANrPr.Text) Then rrcd4.Fields("NrPr").Value = I_PD.RANrPr.Text
 
         rrcd4.Fields("importodepositi").Value = 0
         rrcd4.Fields("importoprelievi").Value = 0
@@ -264,7 +275,7 @@ Partial Module I_PD_Contab
         rrcd4.Fields("europrelievi").Value = 0
 
 
-        Cambio = CDbl(I_PD.RAIrpef.Text)
+        Cambio = Irpef
         If I_PD.RACombo1.Text = "Debito" Then
             rrcd4.Fields("importoprelievi").Value = Cambio
             rrcd4.Fields("europrelievi").Value = Cambio
@@ -299,7 +310,9 @@ Partial Module I_PD_Contab
 
         rrcd4.Fields("idprogettorendiconto").Value = PD_ProgR
         rrcd4.Fields("idprogettoadmin").Value = 0
+        On Error Resume Next
         rrcd4.Fields("NumeroFatturaacuisto").Value = I_PD.RANumeroFattura.Text
+        On Error GoTo errore_encountered
 
         rrcd4.Fields("DValuta").Value = 0
         rrcd4.Fields("AValuta").Value = 0
@@ -374,6 +387,13 @@ Partial Module I_PD_Contab
         Exit Sub
 errore_encountered:
         MsgBox(Err.Description)
-        Resume Next
+        If (rrcd4.State And ObjectStateEnum.adStateOpen) <> 0 Then
+            If rrcd4.EditMode <> EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
+            rrcd4.Close()
+        End If
+        If (rrcd1.State And ObjectStateEnum.adStateOpen) <> 0 Then
+            If rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
     End Sub
 End Module
