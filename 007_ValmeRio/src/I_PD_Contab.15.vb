@@ -415,6 +415,7 @@ Uscire:
         Close_rrcd()
         Exit Sub
 Gestione_Errore:
+        MsgBox(Err.Description)
         Resume Uscire
     End Sub
 End Module
