@@ -48,8 +48,8 @@ Partial Module I_PD_Contab
         ' 1000, not the string "200800".
         rrcd1!importoprelievi = I_PD.RALTotaleRit.Text + 0 + (I_PD.RALPagamento.Text + 0)
         rrcd1!europrelievi = Cambio(I_PD.RALDcValuta.Text, rrcd1("importoprelievi"), I_PD.RALData_report.Text)
-        ' From here on every error is skipped silently, including failed Updates and the register
-        ' updates at the end.
+        ' From here on errors in the field assignments are skipped silently; each Update and the
+        ' register updates at the end report through Errore.
         On Error Resume Next
         rrcd1!DValuta = 0
         rrcd1!AValuta = 0
@@ -71,6 +71,7 @@ Partial Module I_PD_Contab
         rrcd1!ReportLocked = 0
         rrcd1!EtsLocked = 0
         rrcd1!IdPagamento = 0
+        On Error GoTo Errore
         rrcd1.Update()
 
 
@@ -120,6 +121,7 @@ Partial Module I_PD_Contab
         rrcd1!ReportLocked = 0
         rrcd1!EtsLocked = 0
         rrcd1!IdPagamento = 0
+        On Error GoTo Errore
         rrcd1.Update()
         ' The bank payment row is written only when IsNt is false for the payment text.
         If Not IsNt(I_PD.RALPagamento.Text) Then
@@ -135,8 +137,8 @@ Partial Module I_PD_Contab
             rrcd1!idconto = PD_ContoBanca
             rrcd1!IdGruppo = Conto_Collegato(rrcd1!idconto)
 
-            If F_UsaBadge(rrcd4!idconto) Then
-                rrcd4!Badge = F_Badge(PD_Contatto)
+            If F_UsaBadge(rrcd1!idconto) Then
+                rrcd1!Badge = F_Badge(PD_Contatto)
             End If
             rrcd1!Description = PD_Descrizione
             rrcd1!Ref_Nr = I_PD.RALRef_Nr.Text
@@ -176,6 +178,7 @@ Partial Module I_PD_Contab
             rrcd1!ReportLocked = 0
             rrcd1!EtsLocked = 0
             rrcd1!IdPagamento = 0
+            On Error GoTo Errore
             rrcd1.Update()
         End If
 
@@ -190,8 +193,8 @@ Partial Module I_PD_Contab
         rrcd1!idconto = PD_ArrIrpef
         rrcd1!IdGruppo = Conto_Collegato(rrcd1!idconto)
 
-        If F_UsaBadge(rrcd4!idconto) Then
-            rrcd4!idContatto = F_Badge(PD_Contatto)
+        If F_UsaBadge(rrcd1!idconto) Then
+            rrcd1!Badge = F_Badge(PD_Contatto)
         End If
         rrcd1!Description = PD_Descrizione
 
@@ -231,6 +234,7 @@ Partial Module I_PD_Contab
         rrcd1!ReportLocked = 0
         rrcd1!EtsLocked = 0
         rrcd1!IdPagamento = 0
+        On Error GoTo Errore
         rrcd1.Update()
         rrcd1.AddNew()
         rrcd1!idsede = Id_SedeGlobale
@@ -279,6 +283,7 @@ Partial Module I_PD_Contab
         rrcd1!ReportLocked = 0
         rrcd1!EtsLocked = 0
         rrcd1!IdPagamento = 0
+        On Error GoTo Errore
         rrcd1.Update()
 
         ' The recordset is closed before the checks so they see every row of this entry.
@@ -295,7 +300,12 @@ Partial Module I_PD_Contab
         Exit Sub
 Errore:
         MsgBox(Err.Description)
-        Resume Next
+        ' A row left pending would keep rrcd1 from closing, and the next entry from opening it.
+        If (rrcd1.State And ObjectStateEnum.adStateOpen) <> 0 Then
+            If rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        Exit Sub
 
     End Sub
 End Module
