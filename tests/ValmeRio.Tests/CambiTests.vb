@@ -115,4 +115,31 @@ Public Class CambiTests
         Assert.Contains(CStr(Azienda.Chiama("ModuleTraduzioni", "S_InfoRcdNr")) & numero, messaggi)
         Assert.Equal("110:25-0 300:0-25", Movimenti(numero))
     End Sub
+
+    ''' <summary>A negative exchange difference of 25 euro posted by I_DiffCambi, reopened in its
+    ''' correction form I_DiffCambiCorr (as the ledgers' correction opens it), shows -25 and saves
+    ''' unchanged (the form read the zeroed deposit columns and showed 0).</summary>
+    <Fact>
+    Public Sub UnaDifferenzaCambioNegativaSiCorreggeColSuoImporto()
+        Dim f = Apri("I_DiffCambi")
+        Controllo(f, "Iddate").Text = "21/03/2024"
+        Scegli(f, "DcProgetto", 10000002)
+        Scegli(f, "DcCTransitorio", 300)
+        Scegli(f, "DC_Valuta", 1002)
+        Scegli(f, "DCDebito", 110)
+        Controllo(f, "Descrizione").Text = "Differenza cambio negativa"
+        Controllo(f, "V_Euro").Text = "-25"
+        Azienda.Evento(Controllo(f, "V_Euro"), "OnKeyPress", New KeyPressEventArgs(ChrW(13)))
+        Clic(f, "Command1")
+        Azienda.ChiudiForm()
+        Dim numero = Azienda.Sql(Ditta.Db, "select max(numerotransazione) from partitadoppia where idconto = 300").Rows(0)(0)
+        Assert.Equal("110:0-25 300:25-0", Movimenti(numero))
+        Azienda.Campo("VariabiliComuni", "N_transizione") = CDbl(numero)
+        Azienda.Campo("VariabiliComuni", "Sede_Passaggio") = 1
+        Azienda.ModaliChiuse(Sub() Azienda.Chiama("ChiamaCorrezioneContabilità", "Correggi_Contabilità"))
+        Dim c = Azienda.Maschera("I_DiffCambiCorr")
+        Assert.Equal(-25D, CDec(Controllo(c, "V_Euro").Text))
+        Clic(c, "Command1")
+        Assert.Equal("110:0-25 300:25-0", Movimenti(numero))
+    End Sub
 End Class
