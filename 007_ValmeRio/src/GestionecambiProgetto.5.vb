@@ -32,7 +32,7 @@ Partial Module GestionecambiProgetto
         ' 81.00006, stored as 81.00.
         sql = sql & vbCrLf & " europrelievi = round(importoprelievi * 1000000/ " & Int(TassoCalcolato * 1000000) & ", 2),"
         sql = sql & vbCrLf & " eurodepositi = round(importodepositi * 1000000/ " & Int(TassoCalcolato * 1000000) & ", 2)"
-        sql = sql & vbCrLf & ", tassocambio = round(" & Int(TassoCalcolato * 1000000) & "/1000000.0, 2)"
+        sql = sql & vbCrLf & ", tassocambio = round(" & Int(TassoCalcolato * 1000000) & "/1000000.0, 6)"
 
         sql = sql & vbCrLf & " where "
         sql = sql & vbCrLf & " ("
@@ -100,12 +100,15 @@ Partial Module GestionecambiProgetto
         TblOutput = TblOutput & " (SezIva =0 or SezIva is null) "
         TblOutput = TblOutput & " and "
         TblOutput = TblOutput & " ( "
-        ' This filter only chooses between DataReport and datatransazione. The DataF setting plays
-        ' no part here.
-        If Option5 = True Then
-            TblOutput = TblOutput & " DataReport "
+        ' This filter uses the same date column as the update above.
+        If DataF = 1 Then
+            TblOutput = TblOutput & " datafattura "
         Else
-            TblOutput = TblOutput & " datatransazione "
+            If Option5 = True Then
+                TblOutput = TblOutput & " DataReport "
+            Else
+                TblOutput = TblOutput & " datatransazione "
+            End If
         End If
         TblOutput = TblOutput & " between " & StringaData(DataInizio) & " AND " & StringaData(DataFine)
         TblOutput = TblOutput & ") and ("
