@@ -486,7 +486,7 @@ Partial Module GestionecambiProgetto
             CambiApplicaInforEuroStati.ProgressBar1.Visible = True
         ElseIf TreatForms.IsLd("CambiApplicaUICSedi") Then
             CambiApplicaUicSedi.ProgressBar1.Visible = True
-        ElseIf TreatForms.IsLd("CambiApplicaUICSstati") Then
+        ElseIf TreatForms.IsLd("CambiApplicaUICStati") Then
             CambiApplicaUicStati.ProgressBar1.Visible = True
         End If
         Differenza = 0
@@ -581,7 +581,7 @@ Partial Module GestionecambiProgetto
                     CambiApplicaInforEuroStati.ProgressBar1.Value = PP
                 ElseIf TreatForms.IsLd("CambiApplicaUICSedi") Then
                     CambiApplicaUicSedi.ProgressBar1.Value = PP
-                ElseIf TreatForms.IsLd("CambiApplicaUICSstati") Then
+                ElseIf TreatForms.IsLd("CambiApplicaUICStati") Then
                     CambiApplicaUicStati.ProgressBar1.Value = PP
                 End If
                 On Error GoTo 0
