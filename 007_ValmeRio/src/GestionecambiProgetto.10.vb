@@ -471,13 +471,11 @@ Partial Module GestionecambiProgetto
         ElseIf TreatForms.IsLd("CambiApplicaInforEuroStati") Then
             CambiApplicaInforEuroStati.ProgressBar1.Visible = True
             P = P * 100
-            P = P * 100
         ElseIf TreatForms.IsLd("CambiApplicaUicSedi") Then
             CambiApplicaUicSedi.ProgressBar1.Visible = True
             P = P * 100
         ElseIf TreatForms.IsLd("CambiApplicaUicStati") Then
             CambiApplicaUicStati.ProgressBar1.Visible = True
-            P = P * 100
             P = P * 100
         ElseIf TreatForms.IsLd("Gestione_BudgetReportAndSALExtra") Then
             Gestione_BudgetReportAndSALExtra.ProgressBar1.Visible = True
