@@ -541,8 +541,8 @@ Partial Module GestionecambiProgetto
                 ' branch.
                 rrcd13.Close()
             End If
-            ' From here on, every error in the loop is skipped, including progress values the bar
-            ' rejects, until the next iteration reaches On Error GoTo Errore.
+            ' Errors of the progress bar updates below are skipped; normal error handling returns
+            ' before MoveNext.
             On Error Resume Next
             PP = PP + P
             ' Wraps PP back to a single step instead of letting it pass 10000.
@@ -570,6 +570,7 @@ Partial Module GestionecambiProgetto
             ElseIf TreatForms.IsLd("Gestione_BudgetReportAndSALExtra") Then
                 Gestione_BudgetReportAndSALExtra.ProgressBar1.Value = PP
             End If
+            On Error GoTo 0
             rs.MoveNext()
         Loop
 Uscita:
