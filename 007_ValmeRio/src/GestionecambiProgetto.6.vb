@@ -61,11 +61,9 @@ Partial Module GestionecambiProgetto
         cn.Execute(sql)
 
         'VARI CONTROLLI PER ARROTONDAMENTI SULLE CIFRE DI COMODO
-        sql = "update partitadoppia Set Eurodepositi = Round(Eurodepositi, 2) where dataTransazione > " & StringaData(Id_DataBilancio)
-        ' The rounding and the withdrawal-side balancing name partitadoppia directly, so they act
-        ' on that table even when NomeContabilità holds another name. Rounding must come before
-        ' balancing. The balance tests compare sums exactly with zero, and after rounding every
-        ' difference found is a whole number of cents.
+        sql = "update " & NomeContabilità & " Set Eurodepositi = Round(Eurodepositi, 2) where dataTransazione > " & StringaData(Id_DataBilancio)
+        ' Rounding must come before balancing. The balance tests compare sums exactly with zero,
+        ' and after rounding every difference found is a whole number of cents.
         If IsNothing.IsNt(C_Progetto) = False Then
             sql = sql & vbCrLf & " and   ( idprogettorendiconto = " & C_Progetto
             If S_Unione Then
@@ -76,19 +74,7 @@ Partial Module GestionecambiProgetto
 
         cn.Execute(sql)
 
-        sql = "update partitadoppia Set EuroPrelievi = Round(EuroPrelievi, 2) where dataTransazione > " & StringaData(Id_DataBilancio)
-        If IsNothing.IsNt(C_Progetto) = False Then
-            sql = sql & vbCrLf & " and   ( idprogettorendiconto = " & C_Progetto
-            If S_Unione Then
-                sql = sql & Stringa_Unione
-            End If
-            sql = sql & vbCrLf & ")"
-
-        End If
-
-        cn.Execute(sql)
-
-        sql = "update partitadoppia Set Importodepositi = Round(Importodepositi, 2) where dataTransazione > " & StringaData(Id_DataBilancio)
+        sql = "update " & NomeContabilità & " Set EuroPrelievi = Round(EuroPrelievi, 2) where dataTransazione > " & StringaData(Id_DataBilancio)
         If IsNothing.IsNt(C_Progetto) = False Then
             sql = sql & vbCrLf & " and   ( idprogettorendiconto = " & C_Progetto
             If S_Unione Then
@@ -100,7 +86,19 @@ Partial Module GestionecambiProgetto
 
         cn.Execute(sql)
 
-        sql = "update partitadoppia Set ImportoPrelievi = Round(ImportoPrelievi, 2) where dataTransazione > " & StringaData(Id_DataBilancio)
+        sql = "update " & NomeContabilità & " Set Importodepositi = Round(Importodepositi, 2) where dataTransazione > " & StringaData(Id_DataBilancio)
+        If IsNothing.IsNt(C_Progetto) = False Then
+            sql = sql & vbCrLf & " and   ( idprogettorendiconto = " & C_Progetto
+            If S_Unione Then
+                sql = sql & Stringa_Unione
+            End If
+            sql = sql & vbCrLf & ")"
+
+        End If
+
+        cn.Execute(sql)
+
+        sql = "update " & NomeContabilità & " Set ImportoPrelievi = Round(ImportoPrelievi, 2) where dataTransazione > " & StringaData(Id_DataBilancio)
         If IsNothing.IsNt(C_Progetto) = False Then
             sql = sql & vbCrLf & " and   ( idprogettorendiconto = " & C_Progetto
             If S_Unione Then
@@ -278,33 +276,33 @@ Partial Module GestionecambiProgetto
 
         'FINE SISTEMAZIONE CIFRE DI COMODO
 
-        sql = " UPDATE partitadoppia"
+        sql = " UPDATE " & NomeContabilità & ""
         ' Withdrawal-side balancing covers the opposite case: local amounts net to 0 but euro
         ' deposits exceed withdrawals. The surplus is added to the largest row that has only a
         ' euro withdrawal. Passes run with IdMastro 1, then 2, then any account. Example: a
         ' surplus of 0.02 turns a 50.00 withdrawal into 50.02.
         sql = sql & vbCrLf & " SET"
         sql = sql & vbCrLf & " EuroPrelievi = EuroPrelievi "
-        sql = sql & vbCrLf & " + (SELECT Sum(EuroDepositi-EuroPrelievi) FROM Partitadoppia P1"
-        sql = sql & vbCrLf & " WHERE NumeroTransazione=partitadoppia.NumeroTransazione"
-        sql = sql & vbCrLf & " AND IdSede= partitadoppia.IdSede)"
+        sql = sql & vbCrLf & " + (SELECT Sum(EuroDepositi-EuroPrelievi) FROM " & NomeContabilità & " P1"
+        sql = sql & vbCrLf & " WHERE NumeroTransazione=" & NomeContabilità & ".NumeroTransazione"
+        sql = sql & vbCrLf & " AND IdSede= " & NomeContabilità & ".IdSede)"
         sql = sql & vbCrLf & " WHERE "
         sql = sql & vbCrLf & " DataTransazione > " & StringaData(Id_DataBilancio)
         sql = sql & vbCrLf & " And "
-        sql = sql & vbCrLf & " (Select Sum(ImportoDepositi-ImportoPrelievi) FROM Partitadoppia P1"
-        sql = sql & vbCrLf & " WHERE NumeroTransazione=partitadoppia.NumeroTransazione"
-        sql = sql & vbCrLf & " And IdSede= partitadoppia.IdSede)  = 0"
+        sql = sql & vbCrLf & " (Select Sum(ImportoDepositi-ImportoPrelievi) FROM " & NomeContabilità & " P1"
+        sql = sql & vbCrLf & " WHERE NumeroTransazione=" & NomeContabilità & ".NumeroTransazione"
+        sql = sql & vbCrLf & " And IdSede= " & NomeContabilità & ".IdSede)  = 0"
         sql = sql & vbCrLf & " And  "
-        sql = sql & vbCrLf & " (Select Sum(EuroDepositi-EuroPrelievi) FROM Partitadoppia P1"
-        sql = sql & vbCrLf & " WHERE NumeroTransazione=partitadoppia.NumeroTransazione"
-        sql = sql & vbCrLf & " And IdSede= partitadoppia.IdSede) > 0"
+        sql = sql & vbCrLf & " (Select Sum(EuroDepositi-EuroPrelievi) FROM " & NomeContabilità & " P1"
+        sql = sql & vbCrLf & " WHERE NumeroTransazione=" & NomeContabilità & ".NumeroTransazione"
+        sql = sql & vbCrLf & " And IdSede= " & NomeContabilità & ".IdSede) > 0"
         sql = sql & vbCrLf & " And EuroPrelievi > 0"
         sql = sql & vbCrLf & " And IdTransazione = "
         sql = sql & vbCrLf & " (Select TOP 1 IdTransazione"
-        sql = sql & vbCrLf & " FROM Partitadoppia p2"
+        sql = sql & vbCrLf & " FROM " & NomeContabilità & " p2"
         sql = sql & vbCrLf & " INNER JOIN Conti C2 On C2.IdConto= p2.idconto"
-        sql = sql & vbCrLf & " WHERE NumeroTransazione=partitadoppia.NumeroTransazione"
-        sql = sql & vbCrLf & " And P2.IdSede= partitadoppia.IdSede"
+        sql = sql & vbCrLf & " WHERE NumeroTransazione=" & NomeContabilità & ".NumeroTransazione"
+        sql = sql & vbCrLf & " And P2.IdSede= " & NomeContabilità & ".IdSede"
         sql = sql & vbCrLf & " And C2.IdMastro=1"
         sql = sql & vbCrLf & " And EuroPrelievi >0"
         sql = sql & vbCrLf & " And EuroDepositi =0"
@@ -321,29 +319,29 @@ Partial Module GestionecambiProgetto
 
         cn.Execute(sql)
 
-        sql = " UPDATE partitadoppia"
+        sql = " UPDATE " & NomeContabilità & ""
         sql = sql & vbCrLf & " SET"
         sql = sql & vbCrLf & " EuroPrelievi = EuroPrelievi "
-        sql = sql & vbCrLf & " + (SELECT Sum(EuroDepositi-EuroPrelievi) FROM Partitadoppia P1"
-        sql = sql & vbCrLf & " WHERE NumeroTransazione=partitadoppia.NumeroTransazione"
-        sql = sql & vbCrLf & " AND IdSede= partitadoppia.IdSede)"
+        sql = sql & vbCrLf & " + (SELECT Sum(EuroDepositi-EuroPrelievi) FROM " & NomeContabilità & " P1"
+        sql = sql & vbCrLf & " WHERE NumeroTransazione=" & NomeContabilità & ".NumeroTransazione"
+        sql = sql & vbCrLf & " AND IdSede= " & NomeContabilità & ".IdSede)"
         sql = sql & vbCrLf & " WHERE "
         sql = sql & vbCrLf & " DataTransazione > " & StringaData(Id_DataBilancio)
         sql = sql & vbCrLf & " And "
-        sql = sql & vbCrLf & " (Select Sum(ImportoDepositi-ImportoPrelievi) FROM Partitadoppia P1"
-        sql = sql & vbCrLf & " WHERE NumeroTransazione=partitadoppia.NumeroTransazione"
-        sql = sql & vbCrLf & " And IdSede= partitadoppia.IdSede)  = 0"
+        sql = sql & vbCrLf & " (Select Sum(ImportoDepositi-ImportoPrelievi) FROM " & NomeContabilità & " P1"
+        sql = sql & vbCrLf & " WHERE NumeroTransazione=" & NomeContabilità & ".NumeroTransazione"
+        sql = sql & vbCrLf & " And IdSede= " & NomeContabilità & ".IdSede)  = 0"
         sql = sql & vbCrLf & " And  "
-        sql = sql & vbCrLf & " (Select Sum(EuroDepositi-EuroPrelievi) FROM Partitadoppia P1"
-        sql = sql & vbCrLf & " WHERE NumeroTransazione=partitadoppia.NumeroTransazione"
-        sql = sql & vbCrLf & " And IdSede= partitadoppia.IdSede) > 0"
+        sql = sql & vbCrLf & " (Select Sum(EuroDepositi-EuroPrelievi) FROM " & NomeContabilità & " P1"
+        sql = sql & vbCrLf & " WHERE NumeroTransazione=" & NomeContabilità & ".NumeroTransazione"
+        sql = sql & vbCrLf & " And IdSede= " & NomeContabilità & ".IdSede) > 0"
         sql = sql & vbCrLf & " And EuroPrelievi > 0"
         sql = sql & vbCrLf & " And IdTransazione = "
         sql = sql & vbCrLf & " (Select TOP 1 IdTransazione"
-        sql = sql & vbCrLf & " FROM Partitadoppia p2"
+        sql = sql & vbCrLf & " FROM " & NomeContabilità & " p2"
         sql = sql & vbCrLf & " INNER JOIN Conti C2 On C2.IdConto= p2.idconto"
-        sql = sql & vbCrLf & " WHERE NumeroTransazione=partitadoppia.NumeroTransazione"
-        sql = sql & vbCrLf & " And P2.IdSede= partitadoppia.IdSede"
+        sql = sql & vbCrLf & " WHERE NumeroTransazione=" & NomeContabilità & ".NumeroTransazione"
+        sql = sql & vbCrLf & " And P2.IdSede= " & NomeContabilità & ".IdSede"
         sql = sql & vbCrLf & " And C2.IdMastro=2"
         sql = sql & vbCrLf & " And EuroPrelievi >0"
         sql = sql & vbCrLf & " And EuroDepositi =0"
@@ -360,28 +358,28 @@ Partial Module GestionecambiProgetto
 
         cn.Execute(sql)
 
-        sql = " UPDATE partitadoppia"
+        sql = " UPDATE " & NomeContabilità & ""
         sql = sql & vbCrLf & " SET"
         sql = sql & vbCrLf & " EuroPrelievi = EuroPrelievi "
-        sql = sql & vbCrLf & " + (SELECT Sum(EuroDepositi-EuroPrelievi) FROM Partitadoppia P1"
-        sql = sql & vbCrLf & " WHERE NumeroTransazione=partitadoppia.NumeroTransazione"
-        sql = sql & vbCrLf & " AND IdSede= partitadoppia.IdSede)"
+        sql = sql & vbCrLf & " + (SELECT Sum(EuroDepositi-EuroPrelievi) FROM " & NomeContabilità & " P1"
+        sql = sql & vbCrLf & " WHERE NumeroTransazione=" & NomeContabilità & ".NumeroTransazione"
+        sql = sql & vbCrLf & " AND IdSede= " & NomeContabilità & ".IdSede)"
         sql = sql & vbCrLf & " WHERE "
         sql = sql & vbCrLf & " DataTransazione > " & StringaData(Id_DataBilancio)
         sql = sql & vbCrLf & " And "
-        sql = sql & vbCrLf & " (Select Sum(ImportoDepositi-ImportoPrelievi) FROM Partitadoppia P1"
-        sql = sql & vbCrLf & " WHERE NumeroTransazione=partitadoppia.NumeroTransazione"
-        sql = sql & vbCrLf & " And IdSede= partitadoppia.IdSede)  = 0"
+        sql = sql & vbCrLf & " (Select Sum(ImportoDepositi-ImportoPrelievi) FROM " & NomeContabilità & " P1"
+        sql = sql & vbCrLf & " WHERE NumeroTransazione=" & NomeContabilità & ".NumeroTransazione"
+        sql = sql & vbCrLf & " And IdSede= " & NomeContabilità & ".IdSede)  = 0"
         sql = sql & vbCrLf & " And  "
-        sql = sql & vbCrLf & " (Select Sum(EuroDepositi-EuroPrelievi) FROM Partitadoppia P1"
-        sql = sql & vbCrLf & " WHERE NumeroTransazione=partitadoppia.NumeroTransazione"
-        sql = sql & vbCrLf & " And IdSede= partitadoppia.IdSede) > 0"
+        sql = sql & vbCrLf & " (Select Sum(EuroDepositi-EuroPrelievi) FROM " & NomeContabilità & " P1"
+        sql = sql & vbCrLf & " WHERE NumeroTransazione=" & NomeContabilità & ".NumeroTransazione"
+        sql = sql & vbCrLf & " And IdSede= " & NomeContabilità & ".IdSede) > 0"
         sql = sql & vbCrLf & " And EuroPrelievi > 0"
         sql = sql & vbCrLf & " And IdTransazione = "
         sql = sql & vbCrLf & " (Select TOP 1 IdTransazione"
-        sql = sql & vbCrLf & " FROM Partitadoppia p2"
-        sql = sql & vbCrLf & " WHERE NumeroTransazione=partitadoppia.NumeroTransazione"
-        sql = sql & vbCrLf & " And P2.IdSede= partitadoppia.IdSede"
+        sql = sql & vbCrLf & " FROM " & NomeContabilità & " p2"
+        sql = sql & vbCrLf & " WHERE NumeroTransazione=" & NomeContabilità & ".NumeroTransazione"
+        sql = sql & vbCrLf & " And P2.IdSede= " & NomeContabilità & ".IdSede"
         sql = sql & vbCrLf & " And EuroPrelievi >0"
         sql = sql & vbCrLf & " And EuroDepositi =0"
         sql = sql & vbCrLf & " ORDER By EuroPrelievi DESC"
