@@ -1,0 +1,67 @@
+Imports Xunit
+
+''' <summary>
+''' Slips of issue 80 in the balancing of the exchange-rate jobs (GestionecambiProgetto): the
+''' report-column balance (ControllaQuadratura) and the euro rounding (ControllaArrotondamento) on
+''' the ledger that NomeContabilità names, as the budget report of the extra ledger sets it; and the
+''' euro-to-report copy of the NGO analysis (ControllaArrotondamentoSoloDare_Avere).
+''' </summary>
+Public Class SvisteIssue80bTests
+    Inherits Contabilita
+    Implements IClassFixture(Of Azienda)
+
+    Public Sub New(ditta As Azienda)
+        MyBase.New(ditta)
+    End Sub
+
+    ''' <summary>Runs a balancing job on the ledger table given, as the extra ledger's report sets
+    ''' NomeContabilità before it (Gestione_BudgetReportAndSALExtra), then puts the name back.</summary>
+    Private Shared Sub SuContabilita(tabella As String, lavoro As Action)
+        ' The main menu is the form the program has open (LoadForm lists it); the jobs ask for theirs.
+        If Azienda.Campo("TreatForms", "L_Form") Is Nothing Then
+            Azienda.Campo("TreatForms", "L_Form") = New String() {"Avvio_1"}
+            Azienda.Campo("TreatForms", "I_load") = 0.0
+        End If
+        Dim prima = Azienda.Campo("VariabiliComuni", "NomeContabilità")
+        Azienda.Campo("VariabiliComuni", "NomeContabilità") = tabella
+        Try
+            Azienda.ModaliChiuse(lavoro)
+        Finally
+            Azienda.Campo("VariabiliComuni", "NomeContabilità") = prima
+        End Try
+    End Sub
+
+    ''' <summary>An extra-ledger KES entry of May 2024, balanced in euro, with 100 on the report
+    ''' debit of bank account 100 and 99,99 on the report credit of account 200 (ledger 2): the
+    ''' balance on partitadoppiaextra raises the credit to 100 (the credit-side passes updated
+    ''' partitadoppia and left the extra ledger's gap).</summary>
+    <Fact>
+    Public Sub IlPareggioDelRendicontoCorreggeLAvereDellaContabilitaExtra()
+        Azienda.Sql(Ditta.Db, "insert into partitadoppiaExtra (NumeroTransazione, IdSede, DataTransazione, DataReport, IdConto, IdValuta, IsoValuta, IdProgetto, idprogettorendiconto, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi, DareRendiconto, AvereRendiconto) values (8001, 1, @p0, @p0, 100, 1002, 'KES', 10000001, 10000001, 100, 0, 100, 0, 100, 0), (8001, 1, @p0, @p0, 200, 1002, 'KES', 10000001, 10000001, 0, 100, 0, 100, 0, 99.99)", New Date(2024, 5, 10))
+        SuContabilita("partitadoppiaextra", Sub() Azienda.Chiama("GestionecambiProgetto", "ControllaQuadratura", New Date(2024, 1, 1), New Date(2024, 12, 31), 0.0, 0.0, 0.0, False, 0.0, 0.0))
+        Assert.Equal(100D, CDec(Azienda.Sql(Ditta.Db, "select AvereRendiconto from partitadoppiaExtra where NumeroTransazione = 8001 and IdConto = 200").Rows(0)(0)))
+    End Sub
+
+    ''' <summary>A main-ledger KES entry of August 2024 whose euro withdrawal is a cent short of its
+    ''' deposit, while the rates are rounded on partitadoppiaextra (ControllaArrotondamento, as
+    ''' Applica_NewTassiEuro runs it for the extra ledger's report): the main ledger keeps its 50
+    ''' (the withdrawal-side passes corrected partitadoppia to 50,01).</summary>
+    <Fact>
+    Public Sub LArrotondamentoDellaContabilitaExtraNonTaccaLaPartitaDoppia()
+        Azienda.Sql(Ditta.Db, "insert into partitadoppia (NumeroTransazione, IdSede, DataTransazione, DataReport, IdConto, IdValuta, IsoValuta, IdProgetto, idprogettorendiconto, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi) values (8003, 1, @p0, @p0, 100, 1002, 'KES', 10000001, 10000001, 100, 0, 50.01, 0), (8003, 1, @p0, @p0, 200, 1002, 'KES', 10000001, 10000001, 0, 100, 0, 50)", New Date(2024, 8, 10))
+        SuContabilita("partitadoppiaextra", Sub() Azienda.Chiama("GestionecambiProgetto", "ControllaArrotondamento", New Date(2024, 1, 1), New Date(2024, 12, 31), 0.0, False))
+        Assert.Equal(50D, CDec(Azienda.Sql(Ditta.Db, "select EuroPrelievi from partitadoppia where NumeroTransazione = 8003 and IdConto = 200").Rows(0)(0)))
+    End Sub
+
+    ''' <summary>A euro entry of May 2024 already balanced, 50 in and 50 out, with empty report
+    ''' columns: the NGO analysis's rounding check (ControllaArrotondamentoSoloDare_Avere) copies the
+    ''' 50 into DareRendiconto and AvereRendiconto (with no unbalanced entry it jumped past the
+    ''' copy).</summary>
+    <Fact>
+    Public Sub SenzaSquadraturePassaComunqueLEuroAlRendiconto()
+        Azienda.Sql(Ditta.Db, "insert into partitadoppia (NumeroTransazione, IdSede, DataTransazione, DataReport, IdConto, IdValuta, IsoValuta, IdProgetto, idprogettorendiconto, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi, DareRendiconto, AvereRendiconto) values (8002, 1, @p0, @p0, 100, 1001, 'euro', 10000001, 10000001, 50, 0, 50, 0, 0, 0), (8002, 1, @p0, @p0, 200, 1001, 'euro', 10000001, 10000001, 0, 50, 0, 50, 0, 0)", New Date(2024, 5, 10))
+        SuContabilita("Partitadoppia", Sub() Azienda.Chiama("GestionecambiProgetto", "ControllaArrotondamentoSoloDare_Avere", New Date(2024, 5, 1), New Date(2024, 5, 31), 0.0, False))
+        Dim r = Azienda.Sql(Ditta.Db, "select sum(DareRendiconto), sum(AvereRendiconto) from partitadoppia where NumeroTransazione = 8002").Rows(0)
+        Assert.Equal("50 50", CDec(r(0)).ToString("0.##") & " " & CDec(r(1)).ToString("0.##"))
+    End Sub
+End Class
