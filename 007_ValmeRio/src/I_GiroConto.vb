@@ -280,6 +280,8 @@ Partial Friend Class I_GiroConto
                     If Not IsNt(C_ContoDebito) Then DCDebito.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_ContoDebito)
 
                     Descrizione.Focus()
+                Else
+                    Close_rrcd()
                 End If
             Else
                 Close_rrcd()
