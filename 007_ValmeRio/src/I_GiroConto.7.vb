@@ -294,6 +294,8 @@ Partial Friend Class I_GiroConto
 						DcCredito.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_ContoCredito)
 					End If
 					DcCTransitorio.Focus()
+				Else
+					Close_rrcd()
 				End If
 			Else
 				' Reached only when no contact is chosen.
