@@ -186,6 +186,8 @@ Partial Class I_GiroContoCorr
                         DcCredito.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_ContoCredito)
                     End If
                     DcCTransitorio.Focus()
+                Else
+                    Close_rrcd()
                 End If
             Else
                 ' Reached with no contact: the field is emptied and keeps focus until a contact is
