@@ -115,7 +115,7 @@ Partial Friend Class I_GiroContoCorr
 
 
             On Error Resume Next
-            DataCombo2.Text = CaricaValoriControlli.CaricaValore("contatti", "nomesocietà", "idcontatto", C_ContattoDebito)
+            DataCombo2.Text = CaricaValoriControlli.CaricaValore("contatti", "NomeSocietà + ' ' + Badge", "idcontatto", C_ContattoDebito)
 
         End If
 
@@ -305,7 +305,7 @@ Partial Friend Class I_GiroContoCorr
 
             On Error Resume Next
             On Error Resume Next
-            DataCombo4.Text = CaricaValoriControlli.CaricaValore("contatti", "nomesocietà", "idcontatto", C_ContattoCredito)
+            DataCombo4.Text = CaricaValoriControlli.CaricaValore("contatti", "NomeSocietà + ' ' + Badge", "idcontatto", C_ContattoCredito)
 
         End If
 
