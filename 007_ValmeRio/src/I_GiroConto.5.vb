@@ -305,8 +305,8 @@ Partial Friend Class I_GiroConto
          Iddate.Focus() : Exit Sub
       End If
 
-      ' This period check uses the debit project, not the credit one.
-      If DataDefinitivaProgetto(CDate(Iddate.Text), C_progetto_Debito) = False Then
+      ' This period check uses the credit project chosen here.
+      If DataDefinitivaProgetto(CDate(Iddate.Text), C_progetto_Credito) = False Then
          MsgBox(S_WrongDate, MsgBoxStyle.Critical)
          Iddate.Focus()
       Else
