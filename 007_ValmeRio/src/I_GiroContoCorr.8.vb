@@ -281,6 +281,7 @@ Partial Friend Class I_GiroContoCorr
 
         ' CDate needs Iddate to hold a valid date, since no error handler is active at this point.
         ' If DataDefinitivaLeggi fails, focus returns to the date with no message.
+        If Not IsDate(Iddate.Text) Then Iddate.Focus() : Exit Sub
         If Funzioni_datadefinitiva.DataDefinitivaLeggi(CDate(Iddate.Text)) = True Then
         Else
             Iddate.Focus()
