@@ -93,7 +93,7 @@ Partial Friend Class I_GiroConto
         On Error Resume Next
         ' Once the list is loaded, the chosen debit account is shown again; with the error handler
         ' above, a failed lookup leaves the text as it was.
-        If Not IsNt(C_ContoDebito) Then DCDebito.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_ContoDebito)
+        If Not IsNt(C_ContoDebito) Then DCDebito.Text = CaricaValore("conti", If(Option14.Checked, "contoreport + ' ' + nomeconto", "nomeconto + ' ' + contoreport"), "idconto", C_ContoDebito)
     End Sub
     Private Sub DataCombo2_KeyUp(ByVal eventSender As Object, ByVal eventArgs As KeyEventArgs) Handles DataCombo2.KeyUp
         ' Shift is a Boolean, so comparing it with 0 means only an unshifted Delete or F8 is
