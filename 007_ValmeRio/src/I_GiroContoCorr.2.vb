@@ -85,7 +85,7 @@ Partial Friend Class I_GiroContoCorr
 
         On Error Resume Next
         If IsNt(C_ContoDebito) = False Then
-            DCDebito.Text = CaricaValoriControlli.CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_ContoDebito)
+            DCDebito.Text = CaricaValoriControlli.CaricaValore("conti", If(Option14.Checked, "contoreport + ' ' + nomeconto", "nomeconto + ' ' + contoreport"), "idconto", C_ContoDebito)
         End If
 
     End Sub
