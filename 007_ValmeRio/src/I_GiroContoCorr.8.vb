@@ -85,7 +85,7 @@ Partial Friend Class I_GiroContoCorr
         On Error Resume Next
         ' Reloading the list clears the shown account, so the text for C_ContoCredito is put back
         ' after the load.
-        If IsNt(C_ContoCredito) = False Then DcCredito.Text = CaricaValoriControlli.CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_ContoCredito)
+        If IsNt(C_ContoCredito) = False Then DcCredito.Text = CaricaValoriControlli.CaricaValore("conti", If(Option10.Checked, "contoreport + ' ' + nomeconto", "nomeconto + ' ' + contoreport"), "idconto", C_ContoCredito)
 
     End Sub
 
