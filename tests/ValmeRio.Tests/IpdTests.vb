@@ -63,7 +63,7 @@ Public Class IpdTests
     End Function
 
     ''' <summary>A diversion of 100 euro from the bank to the cash, entered on I_Giroconto.</summary>
-    Private Function Giroconto(Optional data As String = "15/03/2024") As List(Of String)
+    Private Function Giroconto(Optional data As String = "15/03/2024", Optional euro As String = "100", Optional prima As Action(Of Form) = Nothing) As List(Of String)
         Azienda.ModaliChiuse(Sub() Azienda.Chiama("TreatForms", "LoadForm", "I_Giroconto", True))
         Assert.True(Azienda.Visibile("I_GiroConto"))
         Dim f = Azienda.Maschera("I_GiroConto")
@@ -75,8 +75,9 @@ Public Class IpdTests
         Scegli(f, "ComboSede1", 1)
         Scegli(f, "DcCredito", 102)
         Scegli(f, "DC_Valuta", 1001)
-        Importo(f, "100")
+        Importo(f, euro)
         f.Controls.Find("Descrizione", True)(0).Text = "Giroconto cassa"
+        If prima IsNot Nothing Then prima(f)
         Return Clic(f, "Command1")
     End Function
 
@@ -100,6 +101,35 @@ Public Class IpdTests
         Assert.Equal("101:80-0 901:0-80", Movimenti(debito))
         Assert.Equal("102:0-80 901:80-0", Movimenti(credito))
         Assert.False(Azienda.Visibile("I_GiroContoCorr"))
+    End Sub
+
+    ''' <summary>The row that I_Giroconto keeps of one side of a diversion in this computer's working
+    ''' table (InserimentoProgetto and the computer's name).</summary>
+    Private Function RigaDiLavoro(numero As Integer) As DataRow
+        Dim tabella = "InserimentoProgetto" & CStr(Azienda.Chiama("ModuliUniversali", "Controlla_stringa", CStr(Azienda.Campo("ApriDbSede", "NomePc"))))
+        Return Azienda.Sql(Ditta.Db, "select * from " & tabella & " where numerotransazione = @p0 and idsede = 1", numero).Rows(0)
+    End Function
+
+    ''' <summary>A diversion of -100 euro: the working row of its debit side turns the sign round and
+    ''' takes a deposit of 100, as the credit side's row does (it kept a withdrawal of -100).</summary>
+    <Fact>
+    Public Sub UnGirocontoNegativoVaInDareNellaRigaDiLavoroDelDebito()
+        Giroconto(euro:="-100")
+        Dim debito = CInt(Azienda.Sql(Ditta.Db, "select max(numerotransazione) from partitadoppiaCollegate").Rows(0)(0))
+        Assert.Equal("101:0-100 901:100-0", Movimenti(debito))
+        Dim riga = RigaDiLavoro(debito)
+        Assert.Equal("100-0", CDec(riga("eurodepositi")).ToString("0") & "-" & CDec(riga("europrelievi")).ToString("0"))
+    End Sub
+
+    ''' <summary>A diversion whose credit side has its own administrative office (Milano): the working
+    ''' row of the credit side takes that office, as its ledger rows do (it took the debit side's).</summary>
+    <Fact>
+    Public Sub LaRigaDiLavoroDelCreditoHaLaSedeAmministrativaDelCredito()
+        If CInt(Azienda.Sql(Ditta.Db, "select count(*) from elencosedi where IdSede = 2").Rows(0)(0)) = 0 Then Azienda.Sql(Ditta.Db, "insert into elencosedi (IdSede, Città) values (2, @p0)", "Milano")
+        Giroconto(prima:=Sub(f) Scegli(f, "ComboSedeAmm1", 2))
+        Dim credito = CInt(Azienda.Sql(Ditta.Db, "select max(numerotransazione1) from partitadoppiaCollegate").Rows(0)(0))
+        Assert.Equal(2, CInt(Azienda.Sql(Ditta.Db, "select max(idsedeamm) from partitadoppia where numerotransazione = @p0", credito).Rows(0)(0)))
+        Assert.Equal(2, CInt(RigaDiLavoro(credito)("idsedeamm")))
     End Sub
 
     <Fact>
