@@ -55,7 +55,7 @@ Partial Friend Class I_GiroContoCorr
         End If
         If IsNt(C_progetto_Credito) Then
 
-            DcProgetto.Focus()
+            DcProgetto1.Focus()
             Exit Sub
         End If
         If IsNt(C_ContoAppoggio) Then
