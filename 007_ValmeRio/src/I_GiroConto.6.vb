@@ -15,7 +15,6 @@ Partial Friend Class I_GiroConto
         ' Both ledger rows share the number left in myNTrans_c, which links the credit line to its
         ' transit line.
         AggiornaProgressivoPrimaNota(myNTrans_c)
-        MsgBox(S_InfoRcdNr & myNTrans_c)
 
         ' Salva_RigaCredito exits early when this box is empty, so the number must be shown before
         ' that save runs.
@@ -190,9 +189,9 @@ Partial Friend Class I_GiroConto
 
         rrcd4.Fields("idsedeamm").Value = C_SedeAmmCredito
 
-        ' From here on a failing field assignment or Update does not stop the routine, so the
-        ' ledger refresh and due-date update below still run.
-        On Error Resume Next
+        ' From here on too a failing field assignment or Update goes on to Command1_Click, so the
+        ' ledger refresh and due-date update below do not run.
+        On Error GoTo 0
 
         rrcd4.Fields("DValuta").Value = 0
         rrcd4.Fields("AValuta").Value = 0
@@ -204,6 +203,7 @@ Partial Friend Class I_GiroConto
         rrcd4.Fields("AValuta").Value = rrcd4.Fields("importoprelievi").Value * 0
         rrcd4.Update()
         rrcd4.Close()
+        MsgBox(S_InfoRcdNr & myNTrans_c)
 
 3:      P_AggiornaLoco(myNTrans_c, Id_SedeGlobale)
 
