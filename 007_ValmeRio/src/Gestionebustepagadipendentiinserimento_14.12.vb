@@ -176,15 +176,14 @@ Partial Friend Class Gestionebustepagadipendentiinserimento_14
         ' the display field. ADO matches field names without regard to case.
         sql = "select idconto,nomeconto + ' ' + contoreport as nomeconto from conti "
         sql = sql & vbCrLf & " where "
-        ' AND binds tighter than OR here, so the "not like '%.0'" filter applies only to accounts
-        ' found through bustepagairpef. Accounts in group D.XI with mastro 2 are listed even when
-        ' contoreport ends in ".0". Add brackets before changing either branch.
-        sql = sql & vbCrLf & " (conti.idgruppi like 'D.XI.%'"
+        ' Both branches are bracketed, so the "not like '%.0'" filter leaves out the summary
+        ' accounts of either.
+        sql = sql & vbCrLf & " ((conti.idgruppi like 'D.XI.%'"
         sql = sql & vbCrLf & " and "
         sql = sql & vbCrLf & " conti.idmastro = 2)"
         ' Accounts already used in a payslip tax row stay selectable even outside the D.XI group,
         ' so existing slips can still show their account.
-        sql = sql & vbCrLf & " or exists ( select idconto from bustepagairpef where bustepagairpef.idconto = conti.idconto)"
+        sql = sql & vbCrLf & " or exists ( select idconto from bustepagairpef where bustepagairpef.idconto = conti.idconto))"
         sql = sql & vbCrLf & " AND not conti.contoreport like '%.0' "
         ' Sorting uses the same joined text that is displayed, so the list appears alphabetical to
         ' the user.
