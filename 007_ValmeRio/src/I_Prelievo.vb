@@ -785,6 +785,7 @@ Uscita:
                     .Select(0, Len(.Text))
                 End With
                 INC_Iddate.Focus()
+                GoTo EventArgs
             ElseIf valida = True Then
                 INC_Iddate.Text = Val_Data
                 DcProgetto.Focus()
