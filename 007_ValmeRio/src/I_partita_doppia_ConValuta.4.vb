@@ -80,9 +80,9 @@ Partial Class I_partita_doppia_ConValuta
         ' Indices follow the SELECT order (0 IDTransazione … 23 Quantita). Adding or moving a
         ' selected column shifts every index here and in FormattaDatagrid.
         DataGrid2.Columns(0).Visible = False
-        DataGrid2.Columns(1).HeaderText = "Conto"
+        DataGrid2.Columns(1).HeaderText = "Budget Item"
         DataGrid2.Columns(1).Width = 70
-        DataGrid2.Columns(2).HeaderText = "Budget Item"
+        DataGrid2.Columns(2).HeaderText = "Conto"
         DataGrid2.Columns(2).Width = 240
         DataGrid2.Columns(3).HeaderText = "Descrizione"
         DataGrid2.Columns(3).Width = 290
