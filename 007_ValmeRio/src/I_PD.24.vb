@@ -198,7 +198,7 @@ Partial Friend Class I_PD
 					' reloaded list stays.
 					CaricaCB(SIDCBitem, sql, "NomeConto", "idconto")
 					On Error Resume Next
-					SIDCBItem.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", PD_ContoCp)
+					SIDCBItem.Text = CaricaValore("conti", If(SAOption10.Checked, "contoreport + ' ' + nomeconto", "nomeconto + ' ' + contoreport"), "idconto", PD_ContoCp)
 				End If
 			' F9 widens the F8 list with the accounts of the current project when one is chosen.
 			' Otherwise the result is the same as F8.
@@ -259,7 +259,7 @@ Partial Friend Class I_PD
 					
 					CaricaCB(SIDCBItem, sql, "NomeConto", "idconto")
 					On Error Resume Next
-					SIDCBItem.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", PD_ContoCp)
+					SIDCBItem.Text = CaricaValore("conti", If(SAOption10.Checked, "contoreport + ' ' + nomeconto", "nomeconto + ' ' + contoreport"), "idconto", PD_ContoCp)
 				End If
 			Case Else
 				
