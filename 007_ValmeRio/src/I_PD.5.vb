@@ -242,7 +242,7 @@ Partial Class I_PD
                 DataGrid2.BeginEdit(True)
 
 
-            Case "NrRes "
+            Case "NrRes"
                 DataGrid2.BeginEdit(True)
 
             Case "Definito"
