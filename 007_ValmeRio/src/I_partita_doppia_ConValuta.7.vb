@@ -157,8 +157,10 @@ Partial Friend Class I_partita_doppia_ConValuta
                         C_SedeCompetenza = Sede_progetto(C_ProgettoRendiconto)
                         ComboSede.Text = CaricaValore("elencosedi", "città", "idsede", PD_SedeCom)
                     End If
+                    Errore = False
                     SalvaPD()
                     Me.Cursor = System.Windows.Forms.Cursors.Default
+                    If Errore Then Exit Sub
                     Description.Text = "Seleziona"
                     DcProgetto.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
                     DcProgetto.BackColor = System.Drawing.ColorTranslator.FromOle(&H99FFFF)

@@ -3,8 +3,8 @@ Partial Class I_partita_doppia_ConValuta
 
     Private Sub SalvaPD()
         Dim Xnumtransazione As Double
-        ' Every failing statement jumps to errori, which shows the message, saves the SQL text and
-        ' resumes at the next statement, so later steps still run after one fails.
+        ' Every failing statement jumps to errori, which shows the message, saves the SQL text,
+        ' sets Errore and stops the save.
         On Error GoTo errori
         AggiornaProgressivoPrimaNota(Xnumtransazione)
         Nrmov.Text = Xnumtransazione
@@ -283,7 +283,8 @@ errori:
         ' sql still holds the last statement built, which is the failing one when cn.Execute
         ' raised the error.
         SalvaInTxtComando(sql)
-        Resume Next
+        Errore = True
+        Exit Sub
 
     End Sub
 
