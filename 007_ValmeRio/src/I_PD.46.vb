@@ -113,7 +113,7 @@ Partial Friend Class I_PD
 		sql = sql & vbCrLf & " WHERE  "
 		' The lowercased company name is matched as a prefix, so the test ignores case; this picks
 		' which first group of conditions opens the WHERE clause.
-		If LCase(ApriDbSede.Nome_Azienda) Like "emergency%" = False Then
+		If LCase(ApriDbSede.Nome_Azienda) Like "emergency*" = False Then
 			
 			' This parenthesis stays open through the contoreport and idmastro filters and is
 			' closed at the line with "not conti.idmastro>4)".
@@ -464,7 +464,7 @@ Partial Friend Class I_PD
 		' Cleared on every project change.
 		BPLC_Personalizza = False
 		
-		If DataValiditaProgetto(CDate(BPLDataReport.Text), PD_ProgR) = False Then MsgBox(S_NonElDate, MsgBoxStyle.Critical)
+		If IsDate(BPLDataReport.Text) AndAlso DataValiditaProgetto(CDate(BPLDataReport.Text), PD_ProgR) = False Then MsgBox(S_NonElDate, MsgBoxStyle.Critical)
 		
 		' The date warning above runs before this empty-project exit.
 		If IsNt(PD_ProgR) = True Then Exit Sub
