@@ -304,6 +304,8 @@ Partial Friend Class I_PD
                         sql = sql & vbCrLf & " Where IdTransazione =" & BP24_Riga
                         cn.Execute(sql)
 
+                        BP24BAggiornaBLines()
+
                         If F_UsaContatto(PD_Conto) = True Then
                             BP24_DcCreditore.Focus()
                             Exit Sub
@@ -372,13 +374,13 @@ Partial Friend Class I_PD
             End If
 
             If IsNt(PD_ProgR) = False And PD_ProgR > 10000001 Then
-                BP24ComboSede.Focus()
-            Else
                 If UsaSedeAmm() = True Then
                     BP24Field.Focus()
                 Else
                     BP24DcValuta.Focus()
                 End If
+            Else
+                BP24ComboSede.Focus()
             End If
         End If
     End Sub
