@@ -25,15 +25,6 @@ Partial Friend Class I_PD
             TRPGrossTransferred.Text = "0,00"
         Else
             TRPGrossTransferred.Text = FormatNumber(TRPGrossTransferred.Text, 2)
-            ' The rate is derived only while it still reads exactly 1 and PD_Val is not 1001. It
-            ' runs before the net is recomputed below, so it uses the net already in the field.
-            ' For example, 990 / 495 = 2,000000.
-            If PD_Val <> 1001 And TRPExcRate.Text + 0 = 1 Then
-                If Not IsNothing.IsNt(TRPAmountInCurr.Text) And IsNumeric(TRPNetTransferred.Text) Then
-                    TRPExcRate.Text = FormatNumber((TRPAmountInCurr.Text - If(IsNumeric(TRPTransfersChargeVal.Text), TRPTransfersChargeVal.Text, "0")) / TRPNetTransferred.Text, 6)
-                End If
-            End If
-
             If Not IsNumeric(TRPNetTransferred.Text) Then
                 TRPNetTransferred.Text = "0,00"
             End If
@@ -46,6 +37,15 @@ Partial Friend Class I_PD
             ' use a comma as decimal separator, so they read as intended only under a culture that
             ' does the same.
             TRPNetTransferred.Text = FormatNumber((TRPGrossTransferred.Text - TRPTransfercharges.Text), 2)
+
+            ' The rate is derived only while it still reads exactly 1 and PD_Val is not 1001. It
+            ' runs after the net is recomputed above, and not on a zero net.
+            ' For example, 990 / 495 = 2,000000.
+            If PD_Val <> 1001 AndAlso TRPExcRate.Text + 0 = 1 Then
+                If Not IsNothing.IsNt(TRPAmountInCurr.Text) And IsNumeric(TRPNetTransferred.Text) AndAlso CDbl(TRPNetTransferred.Text) <> 0 Then
+                    TRPExcRate.Text = FormatNumber((TRPAmountInCurr.Text - If(IsNumeric(TRPTransfersChargeVal.Text), TRPTransfersChargeVal.Text, "0")) / TRPNetTransferred.Text, 6)
+                End If
+            End If
         End If
     End Sub
 	
