@@ -321,10 +321,10 @@ Partial Friend Class I_PD
             TRNetTransferred.Text = FormatNumber(TRGrossTransferred.Text - TRTransfercharges.Text, 2)
 
             ' A rate of exactly 1 on a currency other than 1001 is taken as not yet entered, and
-            ' the rate is derived as amount in currency over net, e.g. 1500 / 1000 = 1,500000.
+            ' the rate is derived as net amount in currency over net, e.g. 1500 / 1000 = 1,500000.
             If PD_Val <> 1001 AndAlso TRExcRate.Text + 0 = 1 Then
                 If Not IsNt(TRAmountInCurr.Text) And IsNumeric(TRNetTransferred.Text) AndAlso CDbl(TRNetTransferred.Text) <> 0 Then
-                    TRExcRate.Text = FormatNumber(TRAmountInCurr.Text / TRNetTransferred.Text, 6)
+                    TRExcRate.Text = FormatNumber((TRAmountInCurr.Text - If(IsNumeric(TRTransfersChargeVal.Text), TRTransfersChargeVal.Text, "0")) / TRNetTransferred.Text, 6)
                 End If
 
             End If
