@@ -478,7 +478,13 @@ TRDCBanca1.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idcont
         CaricaCB(TRDcSpese, sql, "NomeConto", "idconto")
 
         On Error Resume Next
-        If Not IsNothing.IsNt(PD_ContoSpese) Then _
-TRDcSpese.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", PD_ContoSpese)
+        If Not IsNothing.IsNt(PD_ContoSpese) Then
+            ' The restored text uses the same column order as the listed entries.
+            If RadioButton1.Checked Or RadioButton3.Checked Then
+                TRDcSpese.Text = CaricaValore("conti", "contoreport + ' ' + nomeconto", "idconto", PD_ContoSpese)
+            Else
+                TRDcSpese.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", PD_ContoSpese)
+            End If
+        End If
     End Sub
 End Class
