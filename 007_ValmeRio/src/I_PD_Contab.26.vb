@@ -24,21 +24,21 @@ Partial Module I_PD_Contab
 
         End If
 
-        If IsNt(PD_SedeCom) Then
+        If Not IsNt(PD_SedeCom) Then
             sql = "UPDATE TempLggBusta" & NomePc & " "
             sql = sql & vbCrLf & " SET IdSedeCompetenza = " & PD_SedeCom
             cn.Execute(sql)
 
         End If
 
-        If IsNt(PD_SedeAmm) Then
+        If Not IsNt(PD_SedeAmm) Then
             sql = "UPDATE TempLggBusta" & NomePc & " "
             sql = sql & vbCrLf & " SET IdSedeAmm = " & PD_SedeAmm
             cn.Execute(sql)
 
         End If
 
-        If IsNt(PD_Val) Then
+        If Not IsNt(PD_Val) Then
             sql = "UPDATE TempLggBusta" & NomePc & " "
             sql = sql & vbCrLf & " SET IdValuta = " & PD_Val
             cn.Execute(sql)
