@@ -237,27 +237,27 @@ Partial Module GestionecambiProgetto
         ' Credit-side mirror. Where reporting debits exceed credits, the gap is added to the
         ' largest AvereRendiconto among debit-free rows, trying IdMastro 1, then 2, then any
         ' account.
-        sql = " UPDATE partitadoppia"
+        sql = " UPDATE " & NomeContabilità & ""
         sql = sql & vbCrLf & " SET"
         sql = sql & vbCrLf & " AvereRendiconto = AvereRendiconto "
-        sql = sql & vbCrLf & " + (SELECT Sum(DareRendiconto-AvereRendiconto) FROM Partitadoppia P1"
-        sql = sql & vbCrLf & " WHERE NumeroTransazione=partitadoppia.NumeroTransazione"
-        sql = sql & vbCrLf & " AND IdSede= partitadoppia.IdSede)"
+        sql = sql & vbCrLf & " + (SELECT Sum(DareRendiconto-AvereRendiconto) FROM " & NomeContabilità & " P1"
+        sql = sql & vbCrLf & " WHERE NumeroTransazione=" & NomeContabilità & ".NumeroTransazione"
+        sql = sql & vbCrLf & " AND IdSede= " & NomeContabilità & ".IdSede)"
         sql = sql & vbCrLf & " WHERE "
-        sql = sql & vbCrLf & " (Select Sum(EuroDepositi-EuroPrelievi) FROM Partitadoppia P1"
-        sql = sql & vbCrLf & " WHERE NumeroTransazione=partitadoppia.NumeroTransazione"
-        sql = sql & vbCrLf & " And IdSede= partitadoppia.IdSede)  = 0"
+        sql = sql & vbCrLf & " (Select Sum(EuroDepositi-EuroPrelievi) FROM " & NomeContabilità & " P1"
+        sql = sql & vbCrLf & " WHERE NumeroTransazione=" & NomeContabilità & ".NumeroTransazione"
+        sql = sql & vbCrLf & " And IdSede= " & NomeContabilità & ".IdSede)  = 0"
         sql = sql & vbCrLf & " And  "
-        sql = sql & vbCrLf & " (Select Sum(DareRendiconto-AvereRendiconto) FROM Partitadoppia P1"
-        sql = sql & vbCrLf & " WHERE NumeroTransazione=partitadoppia.NumeroTransazione"
-        sql = sql & vbCrLf & " And IdSede= partitadoppia.IdSede) > 0"
+        sql = sql & vbCrLf & " (Select Sum(DareRendiconto-AvereRendiconto) FROM " & NomeContabilità & " P1"
+        sql = sql & vbCrLf & " WHERE NumeroTransazione=" & NomeContabilità & ".NumeroTransazione"
+        sql = sql & vbCrLf & " And IdSede= " & NomeContabilità & ".IdSede) > 0"
         sql = sql & vbCrLf & " And AvereRendiconto > 0"
         sql = sql & vbCrLf & " And IdTransazione = "
         sql = sql & vbCrLf & " (Select TOP 1 IdTransazione"
-        sql = sql & vbCrLf & " FROM Partitadoppia p2"
+        sql = sql & vbCrLf & " FROM " & NomeContabilità & " p2"
         sql = sql & vbCrLf & " INNER JOIN Conti C2 On C2.IdConto= p2.idconto"
-        sql = sql & vbCrLf & " WHERE NumeroTransazione=partitadoppia.NumeroTransazione"
-        sql = sql & vbCrLf & " And P2.IdSede= partitadoppia.IdSede"
+        sql = sql & vbCrLf & " WHERE NumeroTransazione=" & NomeContabilità & ".NumeroTransazione"
+        sql = sql & vbCrLf & " And P2.IdSede= " & NomeContabilità & ".IdSede"
         sql = sql & vbCrLf & " And C2.IdMastro=1"
         sql = sql & vbCrLf & " And AvereRendiconto >0"
         sql = sql & vbCrLf & " And DareRendiconto =0"
@@ -277,27 +277,27 @@ Partial Module GestionecambiProgetto
             sql = sql & vbCrLf & ")"
         End If
         cn.Execute(SQL)
-        sql = " UPDATE partitadoppia"
+        sql = " UPDATE " & NomeContabilità & ""
         sql = sql & vbCrLf & " SET"
         sql = sql & vbCrLf & " AvereRendiconto = AvereRendiconto "
-        sql = sql & vbCrLf & " + (SELECT Sum(DareRendiconto-AvereRendiconto) FROM Partitadoppia P1"
-        sql = sql & vbCrLf & " WHERE NumeroTransazione=partitadoppia.NumeroTransazione"
-        sql = sql & vbCrLf & " AND IdSede= partitadoppia.IdSede)"
+        sql = sql & vbCrLf & " + (SELECT Sum(DareRendiconto-AvereRendiconto) FROM " & NomeContabilità & " P1"
+        sql = sql & vbCrLf & " WHERE NumeroTransazione=" & NomeContabilità & ".NumeroTransazione"
+        sql = sql & vbCrLf & " AND IdSede= " & NomeContabilità & ".IdSede)"
         sql = sql & vbCrLf & " WHERE "
-        sql = sql & vbCrLf & " (Select Sum(EuroDepositi-EuroPrelievi) FROM Partitadoppia P1"
-        sql = sql & vbCrLf & " WHERE NumeroTransazione=partitadoppia.NumeroTransazione"
-        sql = sql & vbCrLf & " And IdSede= partitadoppia.IdSede)  = 0"
+        sql = sql & vbCrLf & " (Select Sum(EuroDepositi-EuroPrelievi) FROM " & NomeContabilità & " P1"
+        sql = sql & vbCrLf & " WHERE NumeroTransazione=" & NomeContabilità & ".NumeroTransazione"
+        sql = sql & vbCrLf & " And IdSede= " & NomeContabilità & ".IdSede)  = 0"
         sql = sql & vbCrLf & " And  "
-        sql = sql & vbCrLf & " (Select Sum(DareRendiconto-AvereRendiconto) FROM Partitadoppia P1"
-        sql = sql & vbCrLf & " WHERE NumeroTransazione=partitadoppia.NumeroTransazione"
-        sql = sql & vbCrLf & " And IdSede= partitadoppia.IdSede) > 0"
+        sql = sql & vbCrLf & " (Select Sum(DareRendiconto-AvereRendiconto) FROM " & NomeContabilità & " P1"
+        sql = sql & vbCrLf & " WHERE NumeroTransazione=" & NomeContabilità & ".NumeroTransazione"
+        sql = sql & vbCrLf & " And IdSede= " & NomeContabilità & ".IdSede) > 0"
         sql = sql & vbCrLf & " And AvereRendiconto > 0"
         sql = sql & vbCrLf & " And IdTransazione = "
         sql = sql & vbCrLf & " (Select TOP 1 IdTransazione"
-        sql = sql & vbCrLf & " FROM Partitadoppia p2"
+        sql = sql & vbCrLf & " FROM " & NomeContabilità & " p2"
         sql = sql & vbCrLf & " INNER JOIN Conti C2 On C2.IdConto= p2.idconto"
-        sql = sql & vbCrLf & " WHERE NumeroTransazione=partitadoppia.NumeroTransazione"
-        sql = sql & vbCrLf & " And P2.IdSede= partitadoppia.IdSede"
+        sql = sql & vbCrLf & " WHERE NumeroTransazione=" & NomeContabilità & ".NumeroTransazione"
+        sql = sql & vbCrLf & " And P2.IdSede= " & NomeContabilità & ".IdSede"
         sql = sql & vbCrLf & " And C2.IdMastro=2"
         sql = sql & vbCrLf & " And AvereRendiconto >0"
         sql = sql & vbCrLf & " And DareRendiconto =0"
@@ -317,26 +317,26 @@ Partial Module GestionecambiProgetto
             sql = sql & vbCrLf & ")"
         End If
         cn.Execute(SQL)
-        sql = " UPDATE partitadoppia"
+        sql = " UPDATE " & NomeContabilità & ""
         sql = sql & vbCrLf & " SET"
         sql = sql & vbCrLf & " AvereRendiconto = AvereRendiconto "
-        sql = sql & vbCrLf & " + (SELECT Sum(DareRendiconto-AvereRendiconto) FROM Partitadoppia P1"
-        sql = sql & vbCrLf & " WHERE NumeroTransazione=partitadoppia.NumeroTransazione"
-        sql = sql & vbCrLf & " AND IdSede= partitadoppia.IdSede)"
+        sql = sql & vbCrLf & " + (SELECT Sum(DareRendiconto-AvereRendiconto) FROM " & NomeContabilità & " P1"
+        sql = sql & vbCrLf & " WHERE NumeroTransazione=" & NomeContabilità & ".NumeroTransazione"
+        sql = sql & vbCrLf & " AND IdSede= " & NomeContabilità & ".IdSede)"
         sql = sql & vbCrLf & " WHERE "
-        sql = sql & vbCrLf & " (Select Sum(EuroDepositi-EuroPrelievi) FROM Partitadoppia P1"
-        sql = sql & vbCrLf & " WHERE NumeroTransazione=partitadoppia.NumeroTransazione"
-        sql = sql & vbCrLf & " And IdSede= partitadoppia.IdSede)  = 0"
+        sql = sql & vbCrLf & " (Select Sum(EuroDepositi-EuroPrelievi) FROM " & NomeContabilità & " P1"
+        sql = sql & vbCrLf & " WHERE NumeroTransazione=" & NomeContabilità & ".NumeroTransazione"
+        sql = sql & vbCrLf & " And IdSede= " & NomeContabilità & ".IdSede)  = 0"
         sql = sql & vbCrLf & " And  "
-        sql = sql & vbCrLf & " (Select Sum(DareRendiconto-AvereRendiconto) FROM Partitadoppia P1"
-        sql = sql & vbCrLf & " WHERE NumeroTransazione=partitadoppia.NumeroTransazione"
-        sql = sql & vbCrLf & " And IdSede= partitadoppia.IdSede) > 0"
+        sql = sql & vbCrLf & " (Select Sum(DareRendiconto-AvereRendiconto) FROM " & NomeContabilità & " P1"
+        sql = sql & vbCrLf & " WHERE NumeroTransazione=" & NomeContabilità & ".NumeroTransazione"
+        sql = sql & vbCrLf & " And IdSede= " & NomeContabilità & ".IdSede) > 0"
         sql = sql & vbCrLf & " And AvereRendiconto > 0"
         sql = sql & vbCrLf & " And IdTransazione = "
         sql = sql & vbCrLf & " (Select TOP 1 IdTransazione"
-        sql = sql & vbCrLf & " FROM Partitadoppia p2"
-        sql = sql & vbCrLf & " WHERE NumeroTransazione=partitadoppia.NumeroTransazione"
-        sql = sql & vbCrLf & " And P2.IdSede= partitadoppia.IdSede"
+        sql = sql & vbCrLf & " FROM " & NomeContabilità & " p2"
+        sql = sql & vbCrLf & " WHERE NumeroTransazione=" & NomeContabilità & ".NumeroTransazione"
+        sql = sql & vbCrLf & " And P2.IdSede= " & NomeContabilità & ".IdSede"
         sql = sql & vbCrLf & " And AvereRendiconto >0"
         sql = sql & vbCrLf & " And DareRendiconto =0"
         sql = sql & vbCrLf & " ORDER By AvereRendiconto DESC"
@@ -471,13 +471,11 @@ Partial Module GestionecambiProgetto
         ElseIf TreatForms.IsLd("CambiApplicaInforEuroStati") Then
             CambiApplicaInforEuroStati.ProgressBar1.Visible = True
             P = P * 100
-            P = P * 100
         ElseIf TreatForms.IsLd("CambiApplicaUicSedi") Then
             CambiApplicaUicSedi.ProgressBar1.Visible = True
             P = P * 100
         ElseIf TreatForms.IsLd("CambiApplicaUicStati") Then
             CambiApplicaUicStati.ProgressBar1.Visible = True
-            P = P * 100
             P = P * 100
         ElseIf TreatForms.IsLd("Gestione_BudgetReportAndSALExtra") Then
             Gestione_BudgetReportAndSALExtra.ProgressBar1.Visible = True
@@ -543,8 +541,8 @@ Partial Module GestionecambiProgetto
                 ' branch.
                 rrcd13.Close()
             End If
-            ' From here on, every error in the loop is skipped, including progress values the bar
-            ' rejects, until the next iteration reaches On Error GoTo Errore.
+            ' Errors of the progress bar updates below are skipped; normal error handling returns
+            ' before MoveNext.
             On Error Resume Next
             PP = PP + P
             ' Wraps PP back to a single step instead of letting it pass 10000.
@@ -572,6 +570,7 @@ Partial Module GestionecambiProgetto
             ElseIf TreatForms.IsLd("Gestione_BudgetReportAndSALExtra") Then
                 Gestione_BudgetReportAndSALExtra.ProgressBar1.Value = PP
             End If
+            On Error GoTo 0
             rs.MoveNext()
         Loop
 Uscita:

@@ -15,7 +15,6 @@ Partial Friend Class I_GiroConto
         ' Both ledger rows share the number left in myNTrans_c, which links the credit line to its
         ' transit line.
         AggiornaProgressivoPrimaNota(myNTrans_c)
-        MsgBox(S_InfoRcdNr & myNTrans_c)
 
         ' Salva_RigaCredito exits early when this box is empty, so the number must be shown before
         ' that save runs.
@@ -190,9 +189,9 @@ Partial Friend Class I_GiroConto
 
         rrcd4.Fields("idsedeamm").Value = C_SedeAmmCredito
 
-        ' From here on a failing field assignment or Update does not stop the routine, so the
-        ' ledger refresh and due-date update below still run.
-        On Error Resume Next
+        ' From here on too a failing field assignment or Update goes on to Command1_Click, so the
+        ' ledger refresh and due-date update below do not run.
+        On Error GoTo 0
 
         rrcd4.Fields("DValuta").Value = 0
         rrcd4.Fields("AValuta").Value = 0
@@ -204,6 +203,7 @@ Partial Friend Class I_GiroConto
         rrcd4.Fields("AValuta").Value = rrcd4.Fields("importoprelievi").Value * 0
         rrcd4.Update()
         rrcd4.Close()
+        MsgBox(S_InfoRcdNr & myNTrans_c)
 
 3:      P_AggiornaLoco(myNTrans_c, Id_SedeGlobale)
 
@@ -244,7 +244,7 @@ Err_Rit:
                 .Fields("idsede").Value = Sede_Passaggio
             End If
 
-            .Fields("idsedeamm").Value = C_SedeAmmDebito
+            .Fields("idsedeamm").Value = C_SedeAmmCredito
             .Fields("NumeroTransazioneTemp").Value = ""
             .Fields("DataTransazione").Value = Iddate.Text
             .Fields("DataFattura").Value = Iddate.Text
@@ -331,11 +331,11 @@ Err_Rit:
             .Fields("importoprelievi").Value = V_Valuta.Text
             .Fields("europrelievi").Value = V_Euro.Text
 
-            If .Fields("importodepositi").Value < 0 Or .Fields("eurodepositi").Value < 0 Then
-                .Fields("importoprelievi").Value = .Fields("importodepositi").Value * -1
-                .Fields("europrelievi").Value = .Fields("eurodepositi").Value * -1
-                .Fields("importodepositi").Value = 0
-                .Fields("eurodepositi").Value = 0
+            If .Fields("importoprelievi").Value < 0 Or .Fields("europrelievi").Value < 0 Then
+                .Fields("importodepositi").Value = .Fields("importoprelievi").Value * -1
+                .Fields("eurodepositi").Value = .Fields("europrelievi").Value * -1
+                .Fields("importoprelievi").Value = 0
+                .Fields("europrelievi").Value = 0
             End If
 
             .Fields("Ref_Nr").Value = ""

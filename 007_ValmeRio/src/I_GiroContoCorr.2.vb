@@ -85,7 +85,7 @@ Partial Friend Class I_GiroContoCorr
 
         On Error Resume Next
         If IsNt(C_ContoDebito) = False Then
-            DCDebito.Text = CaricaValoriControlli.CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_ContoDebito)
+            DCDebito.Text = CaricaValoriControlli.CaricaValore("conti", If(Option14.Checked, "contoreport + ' ' + nomeconto", "nomeconto + ' ' + contoreport"), "idconto", C_ContoDebito)
         End If
 
     End Sub
@@ -111,12 +111,11 @@ Partial Friend Class I_GiroContoCorr
             sql = sql & vbCrLf & " or NomeSocietà + ' ' + Badge like '%" & Controlla_Likestringa(DataCombo2.Text) & "%' "
             sql = sql & vbCrLf & " ORDER BY NomeSocietà  + ' ' + Badge"
 
-            CaricaValoriControlli.CaricaCB(DataCombo4, sql, "nomesocietà", "idcontatto")
             CaricaValoriControlli.CaricaCB(DataCombo2, sql, "nomesocietà", "idcontatto")
 
 
             On Error Resume Next
-            DataCombo2.Text = CaricaValoriControlli.CaricaValore("contatti", "nomesocietà", "idcontatto", C_ContattoDebito)
+            DataCombo2.Text = CaricaValoriControlli.CaricaValore("contatti", "NomeSocietà + ' ' + Badge", "idcontatto", C_ContattoDebito)
 
         End If
 
@@ -152,6 +151,8 @@ Partial Friend Class I_GiroContoCorr
                     DCDebito.Text = CaricaValoriControlli.CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_ContoDebito)
                 End If
                 Descrizione.Focus()
+            Else
+                rrcd21.Close()
             End If
         Else
             On Error Resume Next
@@ -259,6 +260,8 @@ Partial Friend Class I_GiroContoCorr
                         DCDebito.Text = CaricaValoriControlli.CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_ContoDebito)
                     End If
                     Descrizione.Focus()
+                Else
+                    Close_rrcd()
                 End If
             Else
                 Close_rrcd()
@@ -302,7 +305,7 @@ Partial Friend Class I_GiroContoCorr
 
             On Error Resume Next
             On Error Resume Next
-            DataCombo4.Text = CaricaValoriControlli.CaricaValore("contatti", "nomesocietà", "idcontatto", C_ContattoCredito)
+            DataCombo4.Text = CaricaValoriControlli.CaricaValore("contatti", "NomeSocietà + ' ' + Badge", "idcontatto", C_ContattoCredito)
 
         End If
 

@@ -52,6 +52,8 @@ Partial Class I_GiroContoCorr
                         DcCredito.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_ContoCredito)
                     End If
                     DcCTransitorio.Focus()
+                Else
+                    Close_rrcd()
                 End If
 
             ElseIf Not IsNt(C_ContattoCredito) And IsNt(C_ContoCredito) Then
@@ -184,6 +186,8 @@ Partial Class I_GiroContoCorr
                         DcCredito.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_ContoCredito)
                     End If
                     DcCTransitorio.Focus()
+                Else
+                    Close_rrcd()
                 End If
             Else
                 ' Reached with no contact: the field is emptied and keeps focus until a contact is

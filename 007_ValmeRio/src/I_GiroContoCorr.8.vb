@@ -85,7 +85,7 @@ Partial Friend Class I_GiroContoCorr
         On Error Resume Next
         ' Reloading the list clears the shown account, so the text for C_ContoCredito is put back
         ' after the load.
-        If IsNt(C_ContoCredito) = False Then DcCredito.Text = CaricaValoriControlli.CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_ContoCredito)
+        If IsNt(C_ContoCredito) = False Then DcCredito.Text = CaricaValoriControlli.CaricaValore("conti", If(Option10.Checked, "contoreport + ' ' + nomeconto", "nomeconto + ' ' + contoreport"), "idconto", C_ContoCredito)
 
     End Sub
 
@@ -281,15 +281,16 @@ Partial Friend Class I_GiroContoCorr
 
         ' CDate needs Iddate to hold a valid date, since no error handler is active at this point.
         ' If DataDefinitivaLeggi fails, focus returns to the date with no message.
+        If Not IsDate(Iddate.Text) Then Iddate.Focus() : Exit Sub
         If Funzioni_datadefinitiva.DataDefinitivaLeggi(CDate(Iddate.Text)) = True Then
         Else
             Iddate.Focus()
             Exit Sub
         End If
 
-        ' The open-period check uses the debit project C_progetto_Debito, not the receiving
-        ' project chosen here. Only this check shows the S_WrongDate message.
-        If Funzioni_datadefinitiva.DataDefinitivaProgetto(CDate(Iddate.Text), C_progetto_Debito) = False Then
+        ' The open-period check uses the receiving project C_progetto_Credito chosen
+        ' here. Only this check shows the S_WrongDate message.
+        If Funzioni_datadefinitiva.DataDefinitivaProgetto(CDate(Iddate.Text), C_progetto_Credito) = False Then
             MsgBox(S_WrongDate(), MsgBoxStyle.Critical)
             Iddate.Focus()
             Exit Sub

@@ -198,7 +198,7 @@ Partial Friend Class I_PD
 					' reloaded list stays.
 					CaricaCB(SIDCBitem, sql, "NomeConto", "idconto")
 					On Error Resume Next
-					SIDCBItem.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", PD_ContoCp)
+					SIDCBItem.Text = CaricaValore("conti", If(SAOption10.Checked, "contoreport + ' ' + nomeconto", "nomeconto + ' ' + contoreport"), "idconto", PD_ContoCp)
 				End If
 			' F9 widens the F8 list with the accounts of the current project when one is chosen.
 			' Otherwise the result is the same as F8.
@@ -250,12 +250,16 @@ Partial Friend Class I_PD
                     sql = sql & vbCrLf & " or Contoreport like '%" & Controlla_Likestringa(SIDCBItem.Text) & "%' "
                     sql = sql & vbCrLf & " or conti.NomeConto+ ' ' +  conti.contoreport like '%" & Controlla_Likestringa(SIDCBItem.Text) & "%' )"
 
-                    sql = sql & vbCrLf & " ORDER BY NomeConto + ' ' + ContoReport"
+                    If SAOption10.Checked = False Then
+                        sql = sql & vbCrLf & " ORDER BY NomeConto + ' ' + ContoReport"
+                    Else
+                        sql = sql & vbCrLf & " ORDER BY ContoReport + ' ' + NomeConto"
+                    End If
 					
 					
 					CaricaCB(SIDCBItem, sql, "NomeConto", "idconto")
 					On Error Resume Next
-					SIDCBItem.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", PD_ContoCp)
+					SIDCBItem.Text = CaricaValore("conti", If(SAOption10.Checked, "contoreport + ' ' + nomeconto", "nomeconto + ' ' + contoreport"), "idconto", PD_ContoCp)
 				End If
 			Case Else
 				
