@@ -276,7 +276,7 @@ Partial Module GestionecambiProgetto
 
         'FINE SISTEMAZIONE CIFRE DI COMODO
 
-        sql = " UPDATE " & NomeContabilità & ""
+        sql = " UPDATE " & NomeContabilità
         ' Withdrawal-side balancing covers the opposite case: local amounts net to 0 but euro
         ' deposits exceed withdrawals. The surplus is added to the largest row that has only a
         ' euro withdrawal. Passes run with IdMastro 1, then 2, then any account. Example: a
@@ -319,7 +319,7 @@ Partial Module GestionecambiProgetto
 
         cn.Execute(sql)
 
-        sql = " UPDATE " & NomeContabilità & ""
+        sql = " UPDATE " & NomeContabilità
         sql = sql & vbCrLf & " SET"
         sql = sql & vbCrLf & " EuroPrelievi = EuroPrelievi "
         sql = sql & vbCrLf & " + (SELECT Sum(EuroDepositi-EuroPrelievi) FROM " & NomeContabilità & " P1"
@@ -358,7 +358,7 @@ Partial Module GestionecambiProgetto
 
         cn.Execute(sql)
 
-        sql = " UPDATE " & NomeContabilità & ""
+        sql = " UPDATE " & NomeContabilità
         sql = sql & vbCrLf & " SET"
         sql = sql & vbCrLf & " EuroPrelievi = EuroPrelievi "
         sql = sql & vbCrLf & " + (SELECT Sum(EuroDepositi-EuroPrelievi) FROM " & NomeContabilità & " P1"

@@ -13,9 +13,9 @@ Partial Module I_PD_Contab
         Dim NumeroTransazione As Double
         ' The three amounts are read before the number is taken and any row is written, so an
         ' empty or non-numeric one stops the whole payment.
-        Dim Lordo As Decimal = CDbl(I_PD.RAEmLordo.Text)
-        Dim Netto As Decimal = CDbl(I_PD.RANettoPagato.Text)
-        Dim Irpef As Decimal = CDbl(I_PD.RAIrpef.Text)
+        Dim Lordo As Double = CDbl(I_PD.RAEmLordo.Text)
+        Dim Netto As Double = CDbl(I_PD.RANettoPagato.Text)
+        Dim Irpef As Double = CDbl(I_PD.RAIrpef.Text)
         ' The number comes back by reference and must be set before any row is built. All three
         ' rows and every later update are keyed on it.
         ErrorHandling.AggiornaProgressivoPrimaNotaBP(NumeroTransazione)
