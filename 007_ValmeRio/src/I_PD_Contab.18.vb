@@ -350,17 +350,17 @@ Partial Module I_PD_Contab
                             ' The test here is on "Debito", while the net-salary row tests
                             ' "Credito"; text other than these two lands on deposits here and on
                             ' prelievi there.
-                            .Fields("europrelievi").Value = .Fields("europrelievi").Value + (CDbl(I_PD.BPLOneri0.Text) + 0) + (CDbl(I_PD.BPLOneriOng0.Text) + 0)
+                            .Fields("europrelievi").Value = .Fields("europrelievi").Value + (BPLImportoOnere(I_PD.BPLOneri0.Text) + 0) + (BPLImportoOnere(I_PD.BPLOneriOng0.Text) + 0)
 
                         Else
-                            .Fields("eurodepositi").Value = .Fields("eurodepositi").Value + (CDbl(I_PD.BPLOneri0.Text) + 0) + (CDbl(I_PD.BPLOneriOng0.Text) + 0)
+                            .Fields("eurodepositi").Value = .Fields("eurodepositi").Value + (BPLImportoOnere(I_PD.BPLOneri0.Text) + 0) + (BPLImportoOnere(I_PD.BPLOneriOng0.Text) + 0)
                         End If
                     Else
 
                         If I_PD.BPLCombo1.Text = "Debito" Then
-                            .Fields("importoprelievi").Value = .Fields("importoprelievi").Value + (CDbl(I_PD.BPLOneri0.Text) + 0) + (CDbl(I_PD.BPLOneriOng0.Text) + 0)
+                            .Fields("importoprelievi").Value = .Fields("importoprelievi").Value + (BPLImportoOnere(I_PD.BPLOneri0.Text) + 0) + (BPLImportoOnere(I_PD.BPLOneriOng0.Text) + 0)
                         Else
-                            .Fields("importodepositi").Value = .Fields("importodepositi").Value + (CDbl(I_PD.BPLOneri0.Text) + 0) + (CDbl(I_PD.BPLOneriOng0.Text) + 0)
+                            .Fields("importodepositi").Value = .Fields("importodepositi").Value + (BPLImportoOnere(I_PD.BPLOneri0.Text) + 0) + (BPLImportoOnere(I_PD.BPLOneriOng0.Text) + 0)
                         End If
 
                         ' The local sum is converted to euro at BPLDcValuta and the report date.
@@ -478,18 +478,18 @@ Partial Module I_PD_Contab
                         '--------------------------------------------------
                         If I_PD.BPLCombo1.Text = "Debito" Then
                             ' Slot 1 sum: "Debito" to prelievi, otherwise deposits.
-                            .Fields("europrelievi").Value = .Fields("europrelievi").Value + (CDbl(I_PD.BPLOneri1.Text) + 0) + (CDbl(I_PD.BPLOneriOng1.Text) + 0)
+                            .Fields("europrelievi").Value = .Fields("europrelievi").Value + (BPLImportoOnere(I_PD.BPLOneri1.Text) + 0) + (BPLImportoOnere(I_PD.BPLOneriOng1.Text) + 0)
 
                         Else
-                            .Fields("eurodepositi").Value = .Fields("eurodepositi").Value + (CDbl(I_PD.BPLOneri1.Text) + 0) + (CDbl(I_PD.BPLOneriOng1.Text) + 0)
+                            .Fields("eurodepositi").Value = .Fields("eurodepositi").Value + (BPLImportoOnere(I_PD.BPLOneri1.Text) + 0) + (BPLImportoOnere(I_PD.BPLOneriOng1.Text) + 0)
                         End If
                     Else
 
                         If I_PD.BPLCombo1.Text = "Debito" Then
-                            .Fields("importoprelievi").Value = .Fields("importoprelievi").Value + (CDbl(I_PD.BPLOneri1.Text) + 0) + (CDbl(I_PD.BPLOneriOng1.Text) + 0)
+                            .Fields("importoprelievi").Value = .Fields("importoprelievi").Value + (BPLImportoOnere(I_PD.BPLOneri1.Text) + 0) + (BPLImportoOnere(I_PD.BPLOneriOng1.Text) + 0)
 
                         Else
-                            .Fields("importodepositi").Value = .Fields("importodepositi").Value + (CDbl(I_PD.BPLOneri1.Text) + 0) + (CDbl(I_PD.BPLOneriOng1.Text) + 0)
+                            .Fields("importodepositi").Value = .Fields("importodepositi").Value + (BPLImportoOnere(I_PD.BPLOneri1.Text) + 0) + (BPLImportoOnere(I_PD.BPLOneriOng1.Text) + 0)
 
                         End If
 
@@ -603,18 +603,18 @@ Partial Module I_PD_Contab
                         '--------------------------------------------------
                         If I_PD.BPLCombo1.Text = "Debito" Then
                             ' Slot 2 sum: "Debito" to prelievi, otherwise deposits.
-                            .Fields("europrelievi").Value = .Fields("europrelievi").Value + (CDbl(I_PD.BPLOneri2.Text) + 0) + (CDbl(I_PD.BPLOneriOng2.Text) + 0)
+                            .Fields("europrelievi").Value = .Fields("europrelievi").Value + (BPLImportoOnere(I_PD.BPLOneri2.Text) + 0) + (BPLImportoOnere(I_PD.BPLOneriOng2.Text) + 0)
 
                         Else
-                            .Fields("eurodepositi").Value = .Fields("eurodepositi").Value + (CDbl(I_PD.BPLOneri2.Text) + 0) + (CDbl(I_PD.BPLOneriOng2.Text) + 0)
+                            .Fields("eurodepositi").Value = .Fields("eurodepositi").Value + (BPLImportoOnere(I_PD.BPLOneri2.Text) + 0) + (BPLImportoOnere(I_PD.BPLOneriOng2.Text) + 0)
                         End If
                     Else
 
                         If I_PD.BPLCombo1.Text = "Debito" Then
-                            .Fields("importoprelievi").Value = .Fields("importoprelievi").Value + (CDbl(I_PD.BPLOneri2.Text) + 0) + (CDbl(I_PD.BPLOneriOng2.Text) + 0)
+                            .Fields("importoprelievi").Value = .Fields("importoprelievi").Value + (BPLImportoOnere(I_PD.BPLOneri2.Text) + 0) + (BPLImportoOnere(I_PD.BPLOneriOng2.Text) + 0)
 
                         Else
-                            .Fields("importodepositi").Value = .Fields("importodepositi").Value + (CDbl(I_PD.BPLOneri2.Text) + 0) + (CDbl(I_PD.BPLOneriOng2.Text) + 0)
+                            .Fields("importodepositi").Value = .Fields("importodepositi").Value + (BPLImportoOnere(I_PD.BPLOneri2.Text) + 0) + (BPLImportoOnere(I_PD.BPLOneriOng2.Text) + 0)
 
                         End If
 
@@ -729,18 +729,18 @@ Partial Module I_PD_Contab
                         '--------------------------------------------------
                         If I_PD.BPLCombo1.Text = "Debito" Then
                             ' Slot 3 sum: "Debito" to prelievi, otherwise deposits.
-                            .Fields("europrelievi").Value = .Fields("europrelievi").Value + (CDbl(I_PD.BPLOneri3.Text) + 0) + (CDbl(I_PD.BPLOneriOng3.Text) + 0)
+                            .Fields("europrelievi").Value = .Fields("europrelievi").Value + (BPLImportoOnere(I_PD.BPLOneri3.Text) + 0) + (BPLImportoOnere(I_PD.BPLOneriOng3.Text) + 0)
 
                         Else
-                            .Fields("eurodepositi").Value = .Fields("eurodepositi").Value + (CDbl(I_PD.BPLOneri3.Text) + 0) + (CDbl(I_PD.BPLOneriOng3.Text) + 0)
+                            .Fields("eurodepositi").Value = .Fields("eurodepositi").Value + (BPLImportoOnere(I_PD.BPLOneri3.Text) + 0) + (BPLImportoOnere(I_PD.BPLOneriOng3.Text) + 0)
                         End If
                     Else
 
                         If I_PD.BPLCombo1.Text = "Debito" Then
-                            .Fields("importoprelievi").Value = .Fields("importoprelievi").Value + (CDbl(I_PD.BPLOneri3.Text) + 0) + (CDbl(I_PD.BPLOneriOng3.Text) + 0)
+                            .Fields("importoprelievi").Value = .Fields("importoprelievi").Value + (BPLImportoOnere(I_PD.BPLOneri3.Text) + 0) + (BPLImportoOnere(I_PD.BPLOneriOng3.Text) + 0)
 
                         Else
-                            .Fields("importodepositi").Value = .Fields("importodepositi").Value + (CDbl(I_PD.BPLOneri3.Text) + 0) + (CDbl(I_PD.BPLOneriOng3.Text) + 0)
+                            .Fields("importodepositi").Value = .Fields("importodepositi").Value + (BPLImportoOnere(I_PD.BPLOneri3.Text) + 0) + (BPLImportoOnere(I_PD.BPLOneriOng3.Text) + 0)
 
                         End If
 
@@ -855,18 +855,18 @@ Partial Module I_PD_Contab
                         '--------------------------------------------------
                         If I_PD.BPLCombo1.Text = "Debito" Then
                             ' Slot 4 sum: "Debito" to prelievi, otherwise deposits.
-                            .Fields("europrelievi").Value = .Fields("europrelievi").Value + (CDbl(I_PD.BPLOneri4.Text) + 0) + (CDbl(I_PD.BPLOneriOng4.Text) + 0)
+                            .Fields("europrelievi").Value = .Fields("europrelievi").Value + (BPLImportoOnere(I_PD.BPLOneri4.Text) + 0) + (BPLImportoOnere(I_PD.BPLOneriOng4.Text) + 0)
 
                         Else
-                            .Fields("eurodepositi").Value = .Fields("eurodepositi").Value + (CDbl(I_PD.BPLOneri4.Text) + 0) + (CDbl(I_PD.BPLOneriOng4.Text) + 0)
+                            .Fields("eurodepositi").Value = .Fields("eurodepositi").Value + (BPLImportoOnere(I_PD.BPLOneri4.Text) + 0) + (BPLImportoOnere(I_PD.BPLOneriOng4.Text) + 0)
                         End If
                     Else
 
                         If I_PD.BPLCombo1.Text = "Debito" Then
-                            .Fields("importoprelievi").Value = .Fields("importoprelievi").Value + (CDbl(I_PD.BPLOneri4.Text) + 0) + (CDbl(I_PD.BPLOneriOng4.Text) + 0)
+                            .Fields("importoprelievi").Value = .Fields("importoprelievi").Value + (BPLImportoOnere(I_PD.BPLOneri4.Text) + 0) + (BPLImportoOnere(I_PD.BPLOneriOng4.Text) + 0)
 
                         Else
-                            .Fields("importodepositi").Value = .Fields("importodepositi").Value + (CDbl(I_PD.BPLOneri4.Text) + 0) + (CDbl(I_PD.BPLOneriOng4.Text) + 0)
+                            .Fields("importodepositi").Value = .Fields("importodepositi").Value + (BPLImportoOnere(I_PD.BPLOneri4.Text) + 0) + (BPLImportoOnere(I_PD.BPLOneriOng4.Text) + 0)
 
                         End If
 
@@ -1187,7 +1187,7 @@ Fine:
 
         '-----------------------ACCONTI---------------------------------------------
 
-        If IsNt(I_PD.BPLAcconti.Text) And IsNt(PD_ContoBanca) Then
+        If IsNt(I_PD.BPLAcconti.Text) And IsNt(PD_ContoBanca) And IsNt(I_PD.BPLAdvance.Text) Then
             Call Close_rrcd()
             Exit Sub
         End If
@@ -1212,7 +1212,7 @@ Fine:
                 .Fields("dataTransazione").Value = I_PD.BPLDatabusta.Text
                 .Fields("dataFattura").Value = I_PD.BPLDatabusta.Text
 
-                If Len("Pag." & PD_CollaboratoreL & "  " & I_PD.BPLDcContatti.Text) < 61 Then
+                If Len("Pag." & PD_CollaboratoreL & "  " & I_PD.BPLDataReport.Text) < 61 Then
                     .Fields("Description").Value = "Pag." & PD_CollaboratoreL & " " & I_PD.BPLDataReport.Text
                 Else
                     .Fields("Description").Value = Mid("Pag." & PD_CollaboratoreL & " " & I_PD.BPLDataReport.Text, 1, 60)
@@ -1509,7 +1509,7 @@ Fine:
                 .Fields("dataTransazione").Value = I_PD.BPLDatabusta.Text
                 .Fields("dataFattura").Value = I_PD.BPLDatabusta.Text
 
-                If Len("Pag." & PD_CollaboratoreL & "  " & I_PD.BPLCampoDes.Text) < 61 Then
+                If Len("Advance " & PD_CollaboratoreL & "  " & I_PD.BPLCampoDes.Text) < 61 Then
                     .Fields("Description").Value = "Advance " & PD_CollaboratoreL & " " & I_PD.BPLCampoDes.Text
                 Else
                     .Fields("Description").Value = Mid("Pag." & PD_CollaboratoreL & " " & I_PD.BPLCampoDes.Text, 1, 60)
@@ -1783,4 +1783,9 @@ Fine2:
         Resume Fine2
 
     End Sub
+
+    Private Function BPLImportoOnere(ByVal testo As String) As Double
+        If IsNt(testo) Then Return 0
+        Return CDbl(testo)
+    End Function
 End Module
