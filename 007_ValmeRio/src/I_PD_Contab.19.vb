@@ -228,8 +228,8 @@ Partial Module I_PD_Contab
                     ' the slip's account, under its own transaction number from BPLN_Advance.
                     .Fields("idconto").Value = Funzioni_leggi_conto_fornitori.F_AnticipiEspatriati()
                     .Fields("IdGruppo").Value = Funzioni_base.Conto_Collegato(.Fields("idconto").Value)
-                    If Len("Pag. " & I_PD.BPLCampoDes.Text) < 61 Then
-                        .Fields("Description").Value = "Pag. " & I_PD.BPLCampoDes.Text
+                    If Len("Advance " & I_PD.BPLCampoDes.Text) < 61 Then
+                        .Fields("Description").Value = "Advance " & I_PD.BPLCampoDes.Text
                     Else
                         .Fields("Description").Value = Mid("Advance " & I_PD.BPLCampoDes.Text, 1, 60)
                     End If
