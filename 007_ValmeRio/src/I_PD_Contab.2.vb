@@ -57,13 +57,14 @@ Partial Module I_PD_Contab
         rrcd4.Fields("IdSedeCompetenza").Value = PD_SedeCom
         rrcd4.Fields("IdSedeAmm").Value = PD_SedeAmm
 
-        ' From here on, errors no longer jump to adderr. Failures in the rest of the sub are
-        ' skipped and execution continues.
+        ' Failures while setting the badge are skipped and execution continues. A failed update
+        ' jumps to adderr: it runs with rrcd4.Update, as Cn_rrcd1Update swallows its own errors.
         On Error Resume Next
         If F_UsaBadge(rrcd4.Fields("idconto").Value) = True Then
             rrcd4.Fields("Badge").Value = N_Badge
         End If
-        Cn_rrcd1Update(rrcd4)
+        On Error GoTo adderr
+        rrcd4.Update()
 
 
         ' This is the bank-side line. It books the same amount as a deposit under the same Lngg,
@@ -107,7 +108,8 @@ Partial Module I_PD_Contab
         If F_UsaBadge(rrcd4.Fields("idconto").Value) = True Then
             rrcd4.Fields("Badge").Value = N_Badge
         End If
-        Cn_rrcd1Update(rrcd4)
+        On Error GoTo adderr
+        rrcd4.Update()
 
         rrcd4.Close()
 
@@ -125,6 +127,8 @@ L1:
         Exit Sub
 adderr:
         MsgBox(Err.Description)
+        ' A row left pending would keep rrcd4 open, and the next posting from opening it.
+        If rrcd4.State <> ADODB.ObjectStateEnum.adStateClosed AndAlso rrcd4.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
         Resume L1
 
     End Sub
