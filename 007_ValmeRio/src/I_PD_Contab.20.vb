@@ -190,10 +190,10 @@ Partial Module I_PD_Contab
         rrcd4.Fields("IdSedeAmm").Value = PD_SedeAmm
 
 
-        ' From here to the end of the procedure, any runtime error is skipped and execution
-        ' continues with the next statement. This covers the later Update calls and the refresh
+        ' From here to the end of the procedure, any runtime error stops the procedure and is
+        ' passed to the caller. This covers the later Update calls and the refresh
         ' calls after Close.
-        On Error Resume Next
+        On Error GoTo 0
 
         If F_UsaContatto(rrcd4.Fields("idconto").Value) = True Then
             rrcd4.Fields("IdContatto").Value = PD_Contatto
@@ -205,7 +205,7 @@ Partial Module I_PD_Contab
             rrcd4.Fields("Badge").Value = N_Badge
         End If
 
-        On Error Resume Next
+        On Error GoTo 0
 
         rrcd4.Fields("DValuta").Value = 0
         rrcd4.Fields("AValuta").Value = 0
@@ -289,7 +289,7 @@ Partial Module I_PD_Contab
                 rrcd4.Fields("eurodepositi").Value = 0
             End If
 
-            On Error Resume Next
+            On Error GoTo 0
             If F_UsaContatto(rrcd4.Fields("idconto").Value) = True Then
                 rrcd4.Fields("IdContatto").Value = PD_Contatto
             End If
@@ -298,7 +298,7 @@ Partial Module I_PD_Contab
                 rrcd4.Fields("Badge").Value = N_Badge
             End If
 
-            On Error Resume Next
+            On Error GoTo 0
             rrcd4.Fields("DValuta").Value = 0
             rrcd4.Fields("AValuta").Value = 0
             If rrcd4.Fields("IdValuta").Value = 1001 Then
@@ -378,7 +378,7 @@ Partial Module I_PD_Contab
             rrcd4.Fields("IdSedeAmm").Value = PD_SedeAmm
 
 
-            On Error Resume Next
+            On Error GoTo 0
             If F_UsaContatto(rrcd4.Fields("idconto").Value) = True Then
                 rrcd4.Fields("IdContatto").Value = PD_Contatto
             End If
@@ -387,7 +387,7 @@ Partial Module I_PD_Contab
                 rrcd4.Fields("Badge").Value = N_Badge
             End If
 
-            On Error Resume Next
+            On Error GoTo 0
             rrcd4.Fields("DValuta").Value = 0
             rrcd4.Fields("AValuta").Value = 0
             If rrcd4.Fields("IdValuta").Value = 1001 Then
@@ -462,7 +462,7 @@ Partial Module I_PD_Contab
             rrcd4.Fields("IdSedeCompetenza").Value = PD_SedeCom
             rrcd4.Fields("IdSedeAmm").Value = PD_SedeAmm
 
-            On Error Resume Next
+            On Error GoTo 0
             If F_UsaContatto(rrcd4.Fields("idconto").Value) = True Then
                 rrcd4.Fields("IdContatto").Value = PD_Contatto
             End If
@@ -471,7 +471,7 @@ Partial Module I_PD_Contab
                 rrcd4.Fields("Badge").Value = N_Badge
             End If
 
-            On Error Resume Next
+            On Error GoTo 0
             rrcd4.Fields("DValuta").Value = 0
             rrcd4.Fields("AValuta").Value = 0
             If rrcd4.Fields("IdValuta").Value = 1001 Then
