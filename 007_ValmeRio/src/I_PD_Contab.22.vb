@@ -17,6 +17,7 @@ Partial Module I_PD_Contab
 		Dim strValuta As String
 		
 		Dim sedeV As Double
+		Dim InTrans As Boolean
 		
 		Close_rrcd()
 		sedeV = Id_SedeGlobale
@@ -27,14 +28,15 @@ Partial Module I_PD_Contab
 
         I_PD.TRNumReg.Text = NumTransazione
 
-        ' From here any runtime error jumps to Errore, which resumes at the next statement. A
-        ' failing field assignment or lookup is skipped and posting carries on instead of
-        ' stopping.
+        ' From here any runtime error jumps to Errore, which drops the pending row, rolls back the
+        ' rows already written and passes the error to the caller, so posting stops.
         On Error GoTo Errore
         ' This recordset is used only to append rows. It stays open across every AddNew and Update
         ' below and is closed once at the end.
         TblOutput = "select * from partitadoppia where idtransazione =0"
 
+        cn.BeginTrans()
+        InTrans = True
         rrcd4.Open(TblOutput, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         rrcd4.AddNew()
         rrcd4.Fields("idprogetto").Value = 10000001
@@ -106,7 +108,7 @@ Partial Module I_PD_Contab
         ' IdContatto 0 and the badge set.
         If F_UsaContatto(rrcd4.Fields("idconto").Value) = True Then rrcd4.Fields("IdContatto").Value = PD_Contatto
         If F_UsaBadge(rrcd4.Fields("idconto").Value) = True Then rrcd4.Fields("IdContatto").Value = 0 : rrcd4.Fields("Badge").Value = N_Badge
-        On Error Resume Next
+        On Error GoTo Errore
         rrcd4.Fields("DValuta").Value = 0
         rrcd4.Fields("AValuta").Value = 0
 
@@ -143,8 +145,8 @@ Partial Module I_PD_Contab
         rrcd4.Fields("IsoValuta").Value = PD_IsoVal
 
         ' Stores the reciprocal of the reporting rate: a CambioRP of 0.8 gives 1.25. A zero rate
-        ' makes the division fail, and the error handler then skips this assignment.
-        rrcd4.Fields("TassoCambio").Value = 1 / CambioRP
+        ' leaves this field unset, since the division would fail.
+        If CambioRP <> 0 Then rrcd4.Fields("TassoCambio").Value = 1 / CambioRP
 
 
 
@@ -219,7 +221,7 @@ Partial Module I_PD_Contab
         On Error Resume Next
         If F_UsaContatto(rrcd4.Fields("idconto").Value) = True Then rrcd4.Fields("IdContatto").Value = PD_Contatto
         If F_UsaBadge(rrcd4.Fields("idconto").Value) = True Then rrcd4.Fields("IdContatto").Value = 0 : rrcd4.Fields("Badge").Value = N_Badge
-        On Error Resume Next
+        On Error GoTo Errore
         rrcd4.Fields("DValuta").Value = 0
         rrcd4.Fields("AValuta").Value = 0
 
@@ -239,7 +241,7 @@ Partial Module I_PD_Contab
         rrcd4.Fields("AvereRendiconto").Value = rrcd4.Fields("importoprelievi").Value * CambioRP
         rrcd4.Fields("IsoValuta").Value = PD_IsoVal
 
-        rrcd4.Fields("TassoCambio").Value = 1 / CambioRP
+        If CambioRP <> 0 Then rrcd4.Fields("TassoCambio").Value = 1 / CambioRP
         rrcd4.Fields("Dividi").Value = 1
         rrcd4.Update()
 
@@ -315,7 +317,7 @@ Partial Module I_PD_Contab
             On Error Resume Next
             If F_UsaContatto(rrcd4.Fields("idconto").Value) = True Then rrcd4.Fields("IdContatto").Value = PD_Contatto
             If F_UsaBadge(rrcd4.Fields("idconto").Value) = True Then rrcd4.Fields("IdContatto").Value = 0 : rrcd4.Fields("Badge").Value = N_Badge
-            On Error Resume Next
+            On Error GoTo Errore
             rrcd4.Fields("DValuta").Value = 0
             rrcd4.Fields("AValuta").Value = 0
 
@@ -336,7 +338,7 @@ Partial Module I_PD_Contab
             rrcd4.Fields("AvereRendiconto").Value = rrcd4.Fields("importoprelievi").Value * CambioRP
             rrcd4.Fields("IsoValuta").Value = PD_IsoVal
 
-            rrcd4.Fields("TassoCambio").Value = 1 / CambioRP
+            If CambioRP <> 0 Then rrcd4.Fields("TassoCambio").Value = 1 / CambioRP
             rrcd4.Fields("Dividi").Value = 1
 
             rrcd4.Update()
@@ -408,7 +410,7 @@ Partial Module I_PD_Contab
             On Error Resume Next
             If F_UsaContatto(rrcd4.Fields("idconto").Value) = True Then rrcd4.Fields("IdContatto").Value = PD_Contatto
             If F_UsaBadge(rrcd4.Fields("idconto").Value) = True Then rrcd4.Fields("IdContatto").Value = 0 : rrcd4.Fields("Badge").Value = N_Badge
-            On Error Resume Next
+            On Error GoTo Errore
             rrcd4.Fields("DValuta").Value = 0
             rrcd4.Fields("AValuta").Value = 0
 
@@ -428,7 +430,7 @@ Partial Module I_PD_Contab
             rrcd4.Fields("AvereRendiconto").Value = rrcd4.Fields("importoprelievi").Value * CambioRP
             rrcd4.Fields("IsoValuta").Value = PD_IsoVal
 
-            rrcd4.Fields("TassoCambio").Value = 1 / CambioRP
+            If CambioRP <> 0 Then rrcd4.Fields("TassoCambio").Value = 1 / CambioRP
             rrcd4.Fields("Dividi").Value = 1
             rrcd4.Update()
 
@@ -494,7 +496,7 @@ Partial Module I_PD_Contab
             On Error Resume Next
             If F_UsaContatto(rrcd4.Fields("idconto").Value) = True Then rrcd4.Fields("IdContatto").Value = PD_Contatto
             If F_UsaBadge(rrcd4.Fields("idconto").Value) = True Then rrcd4.Fields("IdContatto").Value = 0 : rrcd4.Fields("Badge").Value = N_Badge
-            On Error Resume Next
+            On Error GoTo Errore
             rrcd4.Fields("DValuta").Value = 0
             rrcd4.Fields("AValuta").Value = 0
 
@@ -514,7 +516,7 @@ Partial Module I_PD_Contab
             rrcd4.Fields("AvereRendiconto").Value = rrcd4.Fields("importoprelievi").Value * CambioRP
             rrcd4.Fields("IsoValuta").Value = PD_IsoVal
 
-            rrcd4.Fields("TassoCambio").Value = 1 / CambioRP
+            If CambioRP <> 0 Then rrcd4.Fields("TassoCambio").Value = 1 / CambioRP
             rrcd4.Fields("Dividi").Value = 1
 
             rrcd4.Update()
@@ -524,6 +526,8 @@ Partial Module I_PD_Contab
 
 
         rrcd4.Close()
+        cn.CommitTrans()
+        InTrans = False
 
         I_PD.TRNumReg.Text = NumTransazione
 
@@ -532,7 +536,14 @@ Esci:
 		Exit Sub
         Resume Esci
 Errore:
-        Resume Next
+        Dim ErrNum As Integer = Err.Number
+        Dim ErrDesc As String = Err.Description
+        If rrcd4.State <> ObjectStateEnum.adStateClosed Then
+            If rrcd4.EditMode = EditModeEnum.adEditAdd Then rrcd4.CancelUpdate()
+            rrcd4.Close()
+        End If
+        If InTrans Then cn.RollbackTrans()
+        Err.Raise(ErrNum, , ErrDesc)
 		
 	End Sub
 	
