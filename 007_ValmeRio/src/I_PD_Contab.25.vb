@@ -207,9 +207,9 @@ Errore:
         sql = sql & vbCrLf & " SET IdConto = "
         sql = sql & vbCrLf & " (SELECT   T.IDConto FROM   contatti C INNER JOIN tipoanagrafica T ON C.IdTipoAnagrafica = T.IdTipoAnagrafica "
         sql = sql & vbCrLf & "                         where C.IdContatto =TempLggBusta" & NomePc & ".idcontatto)"
-        ' This applies to every row with a contact, including a cost line whose BP24_Creditore is
-        ' above zero.
-        sql = sql & vbCrLf & "WHERE IdContatto >0"
+        ' This applies only to rows with a contact whose account is still 0, so a cost line keeps
+        ' its chosen account.
+        sql = sql & vbCrLf & "WHERE IdContatto >0 AND IdConto =0"
         cn.Execute(sql)
         ' This must follow the account update, because the group is read from the account just
         ' set.
