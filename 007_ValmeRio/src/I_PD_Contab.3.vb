@@ -61,9 +61,9 @@ Partial Module I_PD_Contab
         rrcd4.Fields("idsedecompetenza").Value = PD_SedeCom
         rrcd4.Fields("idsedeamm").Value = PD_SedeAmm
 
-        ' From here on, errors no longer jump to Err_Form. A failing statement is skipped and the
-        ' procedure continues with the next rows.
-        On Error Resume Next
+        ' From here on, errors still jump to Err_Form. A failing statement stops the procedure
+        ' before the next rows.
+        On Error GoTo Err_Form
 
         rrcd4.Fields("DValuta").Value = 0
         rrcd4.Fields("AValuta").Value = 0
@@ -143,7 +143,7 @@ Partial Module I_PD_Contab
         rrcd4.Fields("idsedecompetenza").Value = PD_SedeCom
         rrcd4.Fields("idsedeamm").Value = PD_SedeAmm
 
-        On Error Resume Next
+        On Error GoTo Err_Form
 
         rrcd4.Fields("DValuta").Value = 0
         rrcd4.Fields("AValuta").Value = 0
@@ -319,6 +319,8 @@ Exitp:
 Err_Form:
         ' Rows already saved by an earlier Update are not removed when an error occurs.
         MsgBox(Err.Description)
+        ' A row left pending would keep rrcd4 open, and the next posting from opening it.
+        If rrcd4.State <> ADODB.ObjectStateEnum.adStateClosed AndAlso rrcd4.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
         Resume Exitp
 
     End Sub
