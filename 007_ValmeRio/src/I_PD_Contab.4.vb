@@ -1,10 +1,12 @@
 Partial Module I_PD_Contab
   Public Sub GCAggLgg_Debito()
     Dim T_Indenni As New ADODB.Recordset
-    ' With Resume Next active, any failing assignment, update or call is skipped and the next line
-    ' still runs, so the routine can end with only one of the two rows written.
-    On Error Resume Next
+    ' Any failing assignment, update or call jumps to Errore_Agg, which undoes the pending rows
+    ' so the routine never ends with only one of the two rows written, and passes the error to
+    ' GCCommand1_Click, which then posts no credit side.
+    On Error GoTo Errore_Agg
     Dim lTransazione As Double
+    Dim bTransazioneAperta As Boolean = False
 
     ' The number set here is stored on both rows and later used to refresh the views and
     ' schedules, which is what ties the pair together.
@@ -19,6 +21,8 @@ Partial Module I_PD_Contab
     ' This recordset is only the vehicle for AddNew on partitadoppia; both rows are added through
     ' it.
     TblOutput = "select * from partitadoppia where idtransazione =0"
+    cn.BeginTrans()
+    bTransazioneAperta = True
     rrcd4.Open(TblOutput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
     rrcd4.AddNew()
 
@@ -111,7 +115,7 @@ Partial Module I_PD_Contab
     If IsNt(PD_SedeAmm) Then PD_SedeAmm = PD_SedeCom
     rrcd4.Fields("idsedeamm").Value = PD_SedeAmm
 
-    On Error Resume Next
+    On Error GoTo Errore_Agg
     rrcd4.Fields("DValuta").Value = 0
     rrcd4.Fields("AValuta").Value = 0
     ' For 1001 the currency columns are forced equal to the euro columns after the sign swap.
@@ -219,6 +223,8 @@ Partial Module I_PD_Contab
 
     Cn_rcd1Update(rrcd4)
     rrcd4.Close()
+    cn.CommitTrans()
+    bTransazioneAperta = False
 
 
     I_PD.GCNumerotransazione_S.Text = lTransazione
@@ -232,9 +238,15 @@ Partial Module I_PD_Contab
 
     Exit Sub
 Errore_Agg:
-    MsgBox(Err.Description)
+    Dim ErrNum As Integer = Err.Number
+    Dim ErrDesc As String = Err.Description
+    If rrcd4.State <> ADODB.ObjectStateEnum.adStateClosed Then
+      If rrcd4.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
+      rrcd4.Close()
+    End If
+    If bTransazioneAperta Then cn.RollbackTrans()
 
-    Resume Next
+    Err.Raise(ErrNum, , ErrDesc)
 
 
   End Sub
