@@ -193,9 +193,9 @@ Partial Module I_PD_Contab
         'FASE prova
         rrcd4.Fields("idsedeamm").Value = PD_SedeAmmDiv
 
-        ' From here on, errors in the second entry's fields, its Update and the Close are ignored.
-        ' The flow then always reaches NoDoppio.
-        On Error Resume Next
+        ' From here on, errors in the second entry's fields, its Update and the Close go to errdoppio.
+        ' The flow reaches NoDoppio only when they succeed.
+        On Error GoTo errdoppio
         rrcd4.Fields("DValuta").Value = 0
         rrcd4.Fields("AValuta").Value = 0
         If rrcd4.Fields("IdValuta").Value = 1001 Then
@@ -230,6 +230,8 @@ errore_Agg_Credito:
 errdoppio:
 
         MsgBox(Err.Description)
+        ' A row left pending would keep rrcd4 open, and the next posting from opening it.
+        If rrcd4.State <> ADODB.ObjectStateEnum.adStateClosed AndAlso rrcd4.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
         Close_rrcd()
 
     End Sub
