@@ -985,9 +985,9 @@ L_R:
             ' Shares are rounded to two decimals, so the row on which the accumulated percentage
             ' reaches exactly 100 takes the remainder instead, and the INAIL rows add up to
             ' xInailE to the cent. With a split of 35 and 65 and xInailE of 10.01, the first row
-            ' gets 3.50 and the last gets 10.01 - 3.50 = 6.51. The test is an exact equality on
-            ' the running Double.
-            If ArrotondamentoPercentuale = 100 Then
+            ' gets 3.50 and the last gets 10.01 - 3.50 = 6.51. The test compares the running
+            ' Double rounded to two decimals.
+            If Math.Round(ArrotondamentoPercentuale, 2) = 100 Then
                 TestImpPartitaQO = xInailE - TestImpPartita
             End If
 
@@ -1095,7 +1095,7 @@ Saltainail:
             ' The INPS remainder is taken from ImportoOneri0, which only the INPS rows add to.
             ' Each employer charge needs its own running total, and sharing one would make the
             ' last row wrong.
-            If ArrotondamentoPercentuale = 100 Then
+            If Math.Round(ArrotondamentoPercentuale, 2) = 100 Then
                 TestImpPartitaQO = xInpsE - ImportoOneri0
             End If
 
@@ -1199,7 +1199,7 @@ Saltainps:
             TestImpPartitaQO = FormatNumber(xAltriFondiE * cur / 100, 2)
             ' The AltriFondi remainder is taken from xIrpef3, which only the AltriFondi rows add
             ' to. Despite its name, it is the running total for this charge alone.
-            If ArrotondamentoPercentuale = 100 Then
+            If Math.Round(ArrotondamentoPercentuale, 2) = 100 Then
                 TestImpPartitaQO = xAltriFondiE - xIrpef3
             End If
 
