@@ -10,6 +10,7 @@ Partial Module I_PD_Contab
 		Dim NumeroRegistrazione As Double
 		Dim rsDati As ADODB.Recordset
 		rsDati = New ADODB.Recordset
+		Dim InTransazione As Boolean = False
 
 		' The office of competence is recomputed only for a set project above 10000001. Otherwise
 		' it keeps its current value.
@@ -28,6 +29,8 @@ Partial Module I_PD_Contab
 		TblOutput = "select * from partitadoppia where idtransazione =0"
 		' A keyset cursor with pessimistic locking is used so the recordset accepts AddNew and
 		' Update. The filter serves only to open it before rows are added.
+		cn.BeginTrans()
+		InTransazione = True
 		rrcd4.Open(TblOutput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
 		'  *************Euro come valuta**********************
@@ -244,6 +247,8 @@ Partial Module I_PD_Contab
 		End If
 
 		rrcd4.Close()
+		cn.CommitTrans()
+		InTransazione = False
 
 		I_PD.ACVNumerotransazione_S.Text = NumeroRegistrazione
 
@@ -256,10 +261,17 @@ Partial Module I_PD_Contab
 
 ErrorHandler:
 
-		MsgBox(Err.Description)
-		' After the message, execution resumes at the statement after the one that failed, so the
-		' later fields and entries are still written and Update still runs.
-		Resume Next
+		Dim ErrNum As Integer = Err.Number
+		Dim ErrDesc As String = Err.Description
+		' The pending row is discarded and the entries already written for this transaction are
+		' rolled back, so no partial set is kept. The error goes to AVCCommand1_Click, which shows
+		' it and posts no counter side.
+		If rrcd4.State = ADODB.ObjectStateEnum.adStateOpen Then
+			If rrcd4.EditMode = ADODB.EditModeEnum.adEditAdd Then rrcd4.CancelUpdate()
+			rrcd4.Close()
+		End If
+		If InTransazione Then cn.RollbackTrans()
+		Err.Raise(ErrNum, , ErrDesc)
 
 	End Sub
 
