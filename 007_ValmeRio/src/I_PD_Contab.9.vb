@@ -20,8 +20,8 @@ Partial Module I_PD_Contab
         MsgBox(S_InfoRcdNr() & N_Progressivo)
         I_PD.ACVNumerotransazione_C.Text = N_Progressivo
         ' Until the handler is set below, any failure while opening or filling the first row is
-        ' skipped silently, leaving that field unset.
-        On Error Resume Next
+        ' shown and stops the posting before that row is saved.
+        On Error GoTo ERR_riga
         ' The recordset is used only for AddNew; the filter keeps existing rows out unless one has
         ' idtransazione 0.
         TblOutput = "select * from partitadoppia where idtransazione =0"
@@ -106,7 +106,9 @@ Partial Module I_PD_Contab
         rrcd4.Fields("ReportLocked").Value = 0
         rrcd4.Fields("EtsLocked").Value = 0
         rrcd4.Fields("Dividi").Value = 1
+        On Error GoTo ERR_riga
         rrcd4.Update()
+        On Error GoTo ERR_aggiorna
 
         ' Counter-account row: the euro amount goes in as a deposit, balancing the withdrawal
         ' above.
@@ -191,9 +193,17 @@ Partial Module I_PD_Contab
         Exit Sub
 ERR_aggiorna:
         MsgBox(Err.Description)
-        ' Execution continues after any error, so a failed first Update still leads to the second
-        ' row being written.
+        ' Execution continues after the errors routed here.
         Resume Next
+ERR_riga:
+        ' The error goes to AVCCommand1_Click, which shows it and saves no transfer for it.
+        Dim ErrNum As Integer = Err.Number
+        Dim ErrDesc As String = Err.Description
+        If rrcd4.State = ADODB.ObjectStateEnum.adStateOpen Then
+            If rrcd4.EditMode = ADODB.EditModeEnum.adEditAdd Then rrcd4.CancelUpdate()
+            rrcd4.Close()
+        End If
+        Err.Raise(ErrNum, , ErrDesc)
     End Sub
 
 End Module
