@@ -30,7 +30,7 @@ Partial Module I_PD_Contab
         rrcd4.Fields("Description").Value = PD_Descrizione
         rrcd4.Fields("Ref_Nr").Value = I_PD.ICPRef_Nr.Text
 
-        If Not IsDBNull(I_PD.ICPNrPr.Text) Then rrcd4.Fields("NrPr").Value = I_PD.ICPNrPr.Text
+        If Not IsNt(I_PD.ICPNrPr.Text) Then rrcd4.Fields("NrPr").Value = I_PD.ICPNrPr.Text
         rrcd4.Fields("IdValuta").Value = PD_Val
 
         rrcd4.Fields("dataFattura").Value = I_PD.ICPDataFattura.Text
@@ -141,7 +141,7 @@ Partial Module I_PD_Contab
         rrcd4.Fields("Description").Value = PD_Descrizione
         rrcd4.Fields("Ref_Nr").Value = I_PD.ICPRef_Nr.Text
 
-        If Not IsDBNull(I_PD.ICPNrPr.Text) Then rrcd4.Fields("NrPr").Value = I_PD.ICPNrPr.Text
+        If Not IsNt(I_PD.ICPNrPr.Text) Then rrcd4.Fields("NrPr").Value = I_PD.ICPNrPr.Text
 
         rrcd4.Fields("dataFattura").Value = I_PD.ICPDataFattura.Text
 
