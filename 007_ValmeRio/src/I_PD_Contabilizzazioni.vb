@@ -47,8 +47,8 @@ Partial Module I_PD_Contab
         rrcd4!idsedeamm = I_PD_Variabili.PD_SedeAmm
 
 
-        ' From here on, errors are skipped. A column that fails to set no longer aborts the row or
-        ' reaches Errore_Locale.
+        ' From here until the Update, errors are skipped. A column that fails to set no longer
+        ' aborts the row or reaches Errore_Locale.
         On Error Resume Next
         rrcd4!DValuta = 0
         rrcd4!AValuta = 0
@@ -64,6 +64,7 @@ Partial Module I_PD_Contab
         rrcd4!ReportLocked = 0
         rrcd4!EtsLocked = 0
         rrcd4!Dividi = 1
+        On Error GoTo Errore_Locale
         rrcd4.Update()
 
         'è la seconda riga quella del conto cassa
@@ -118,6 +119,7 @@ Partial Module I_PD_Contab
         rrcd4!ReportLocked = 0
         rrcd4!EtsLocked = 0
         rrcd4!Dividi = 1
+        On Error GoTo Errore_Locale
         rrcd4.Update()
 
         rrcd4.Close()
@@ -128,6 +130,8 @@ Partial Module I_PD_Contab
         GoTo Uscita
 Errore_Locale:
         MsgBox(Err.Description)
+        ' A row left pending would keep rrcd4 open, and the next posting from opening it.
+        If rrcd4.State <> ADODB.ObjectStateEnum.adStateClosed AndAlso rrcd4.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
         Resume Uscita
 Uscita:
 
@@ -212,6 +216,12 @@ Uscita:
 
         If IsNt(PD_Contatto) Or IsNt(PD_SedeCom) Or IsNt(PD_Val) Or IsNt(PD_CInailE) Or IsNt(PD_CInail) Or IsNt(PD_CInpsE) Or IsNt(PD_CInps) Then
             GoTo ErroreDati
+        End If
+        If Not IsDate(I_PD.BPDataReport.Text) Then
+            MsgBox(S_WrongDate)
+            I_PD.BPDataReport.Focus()
+            BPErrore_Dati = True
+            Exit Sub
         End If
         Dim ddatabusta As System.DateTime = I_PD.BPDatabusta.Text
         Dim dDatareport As System.DateTime = I_PD.BPDataReport.Text
