@@ -21,8 +21,8 @@ Partial Module I_PD_FondiContab
             .Fields("grossTransferred").Value = CDbl(I_PD_Fondi.FRLNetTransferred.Text) + 0
             .Fields("Transfercharges").Value = 0
             ' Net is the transferred amount minus the exchange difference. For example, 1000 - 25
-            ' = 975. An empty difference box makes CDbl raise, so this field is left unset.
-            .Fields("NetTransferred").Value = CDbl(I_PD_Fondi.FRLNetTransferred.Text) + 0 - (CDbl(I_PD_Fondi.FRLDiffCambioCambiati.Text) + 0)
+            ' = 975. An empty difference box counts as 0.
+            .Fields("NetTransferred").Value = CDbl(I_PD_Fondi.FRLNetTransferred.Text) + 0 - If(IsNt(I_PD_Fondi.FRLDiffCambioCambiati.Text), 0.0, CDbl(I_PD_Fondi.FRLDiffCambioCambiati.Text) + 0)
             .Fields("Grossbirr").Value = I_PD_Fondi.FRLgrossbirr.Text
             .Fields("Bankcharges").Value = I_PD_Fondi.FRLBankcharges.Text
             .Fields("Received").Value = I_PD_Fondi.FRLreceived.Text
@@ -96,7 +96,7 @@ Partial Module I_PD_FondiContab
 
 
 
-        On Error Resume Next
+        On Error GoTo Errore_Handler
 
         Dim Progr As Double
         ' Both lines below share this number, and FRLSalvaTrasfRicevuti later stores it as
@@ -124,7 +124,7 @@ Partial Module I_PD_FondiContab
 
         rrcd4.Fields("DataReport").Value = I_PD_Fondi.FRLIddate.Text
         rrcd4.Fields("eurodepositi").Value = 0
-        rrcd4.Fields("europrelievi").Value = CDbl(I_PD_Fondi.FRLDiffCambioCambiati.Text) + 0
+        rrcd4.Fields("europrelievi").Value = If(IsNt(I_PD_Fondi.FRLDiffCambioCambiati.Text), 0.0, CDbl(I_PD_Fondi.FRLDiffCambioCambiati.Text) + 0)
         rrcd4.Fields("importodepositi").Value = 0
         rrcd4.Fields("importoprelievi").Value = 0
         ' A negative amount is moved to the opposite column as a positive value. For example,
@@ -202,6 +202,7 @@ Partial Module I_PD_FondiContab
         rrcd4.Fields("TassoCambio").Value = 1 / TassoRend
         rrcd4.Fields("Dividi").Value = 1
 
+        On Error GoTo Errore_Handler
         rrcd4.Update()
         ' This is the counterpart line. It reuses TassoRend and IsoValuta from the first line, so
         ' both sides use the same rate.
@@ -234,7 +235,7 @@ Partial Module I_PD_FondiContab
         rrcd4.Fields("importodepositi").Value = 0
         rrcd4.Fields("importoprelievi").Value = 0
         rrcd4.Fields("importodepositi").Value = 0
-        rrcd4.Fields("eurodepositi").Value = CDbl(I_PD_Fondi.FRLDiffCambioCambiati.Text) + 0
+        rrcd4.Fields("eurodepositi").Value = If(IsNt(I_PD_Fondi.FRLDiffCambioCambiati.Text), 0.0, CDbl(I_PD_Fondi.FRLDiffCambioCambiati.Text) + 0)
         rrcd4.Fields("europrelievi").Value = 0
 
         If rrcd4.Fields("importodepositi").Value < 0 Then
@@ -284,6 +285,7 @@ Partial Module I_PD_FondiContab
         rrcd4.Fields("IsoValuta").Value = IsoValuta
         rrcd4.Fields("TassoCambio").Value = 1 / TassoRend
         rrcd4.Fields("Dividi").Value = 1
+        On Error GoTo Errore_Handler
         rrcd4.Update()
 
 Uscita:
@@ -295,6 +297,10 @@ Uscita:
         Exit Sub
 Errore_Handler:
         MsgBox(Err.Description)
-        Resume Uscita
+        Resume Annulla
+Annulla:
+        On Error Resume Next
+        rrcd4.CancelUpdate()
+        rrcd4.Close()
     End Sub
 End Module
