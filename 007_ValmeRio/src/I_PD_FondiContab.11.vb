@@ -16,7 +16,7 @@ Partial Module I_PD_FondiContab
         ' already held in PD_SedeCom is kept.
         If IsNothing.IsNt(PD_ProgR) = False And PD_ProgR > 10000001 Then PD_SedeCom = Sede_progetto(PD_ProgR)
 
-        On Error Resume Next
+        On Error GoTo Errore
         ' VarTr receives the next ledger number here and is shown to the user before any row is
         ' written.
         AggiornaProgressivoPrimaNota(VarTr)
@@ -127,6 +127,7 @@ Partial Module I_PD_FondiContab
             ' 1.25.
             rrcd4!TassoCambio = 1 / wTasso
             rrcd4!Dividi = 1
+            On Error GoTo Errore
             .Update()
 
 
@@ -213,6 +214,7 @@ Partial Module I_PD_FondiContab
             rrcd4!Isovaluta = C_valR
             rrcd4!TassoCambio = 1 / wTasso
             rrcd4!Dividi = 1
+            On Error GoTo Errore
             .Update()
             .Close()
 
@@ -226,6 +228,10 @@ Uscita:
         Exit Sub
 Errore:
         MsgBox(Err.Description)
+        If rrcd4.State = ADODB.ObjectStateEnum.adStateOpen Then
+            If rrcd4.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
+            rrcd4.Close()
+        End If
         Resume Uscita
 
     End Sub
