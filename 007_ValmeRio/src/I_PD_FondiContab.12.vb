@@ -23,7 +23,7 @@ Partial Module I_PD_FondiContab
         End If
         ' Adding 0 makes VB treat the text boxes as numbers. Example: gross 1000, charges 25 gives
         ' received 975.
-        I_PD_Fondi.CNGCreceived.Text = I_PD_Fondi.CNGCgrossbirr.Text + 0 - (I_PD_Fondi.CNGCBankcharges.Text + 0)
+        I_PD_Fondi.CNGCreceived.Text = I_PD_Fondi.CNGCgrossbirr.Text + 0 - (IIf(IsNt(I_PD_Fondi.CNGCBankcharges.Text), "0", I_PD_Fondi.CNGCBankcharges.Text) + 0)
         ' Example: 975 at rate 50 gives 19.50 received.
         CNGCC_Received = I_PD_Fondi.CNGCreceived.Text / I_PD_Fondi.CNGCExchangeRate_C.Text
         CNGCC_Received = Math.Round(CNGCC_Received, 2)
@@ -52,6 +52,7 @@ Partial Module I_PD_FondiContab
         I_PD_Fondi.CNGCNumTr_C.Text = ContaTrans
         ' The recordset is opened only to append rows with AddNew.
         TblOutput = "select * from partitadoppia where idtransazione =0"
+        On Error GoTo Errore
         rrcd4.Open(TblOutput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         rrcd4.AddNew()
         ' Transfer row: the gross amount and the transferred amount go on the withdrawal side.
@@ -273,6 +274,9 @@ Partial Module I_PD_FondiContab
         rrcd4.Close()
         Call CreaViewes_14.P_AggiornaLoco(ContaTrans, Identificasede.Id_SedeGlobale)
 Fine:
+        ' A row still pending from AddNew would keep rrcd4 from closing.
+        On Error Resume Next
+        rrcd4.CancelUpdate()
         Close_rrcd()
         Exit Sub
 Errore:
