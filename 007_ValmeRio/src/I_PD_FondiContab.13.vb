@@ -108,7 +108,7 @@ Partial Module I_PD_FondiContab
         Else
             rrcd4.Fields("IdSedeCompetenza").Value = PD_SedeComDiv
         End If
-        If IsNt(PD_ProgRDiv) Then
+        If IsNt(PD_SedeAmmDiv) Then
             PD_SedeAmmDiv = rrcd4.Fields("IdSedeCompetenza").Value
         End If
 
