@@ -17,7 +17,7 @@ Partial Module I_PD_FondiContab
         ' otherwise PD_SedeComDiv keeps its current value.
         If Not IsNothing.IsNt(PD_ProgRDiv) And PD_ProgRDiv > 10000001 Then PD_SedeComDiv = Funzioni.Sede_progetto(PD_ProgRDiv)
 
-        On Error Resume Next
+        On Error GoTo CNGCLggDiffCambio_Err
         ' The number is shown and put into CNGCNumTr_DC before the amount is checked, so the exits
         ' below leave it displayed even when no row is written.
         AggiornaProgressivoPrimaNota(NumTrans)
@@ -90,7 +90,6 @@ Partial Module I_PD_FondiContab
             PD_SedeAmm = PD_SedeComDiv
         End If
         rrcd4.Fields("IdSedeAmm").Value = PD_SedeAmm
-        On Error Resume Next
 
         rrcd4.Fields("DValuta").Value = 0
         rrcd4.Fields("AValuta").Value = 0
@@ -170,7 +169,6 @@ Partial Module I_PD_FondiContab
         End If
         rrcd4.Fields("IdSedeAmm").Value = PD_SedeAmm
 
-        On Error Resume Next
         rrcd4.Fields("DValuta").Value = 0
         rrcd4.Fields("AValuta").Value = 0
 
@@ -200,6 +198,10 @@ CNGCLggDiffCambio_Exit:
 
 CNGCLggDiffCambio_Err:
         MsgBox(Err.Description)
+        If rrcd4.State = ADODB.ObjectStateEnum.adStateOpen Then
+            If rrcd4.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
+            rrcd4.Close()
+        End If
         Resume CNGCLggDiffCambio_Exit
 
     End Sub
@@ -271,6 +273,7 @@ CNGCLggDiffCambio_Err:
             .Fields("IdProgettoAdmin").Value = PD_Contatto
         End With
 
+        On Error GoTo 0
         rrcd1.Update()
         rrcd1.Close()
         ' Builds ID from each row's own office; for example, idsede1 3 and IdAutonumber 42 give
