@@ -40,7 +40,7 @@ Partial Module I_PD_FondiContab
     ''' Adds one Transfershq row built from the IPR fields and the PD_ selections.
     ''' </summary>
     Public Sub IPR_TrasfHqToHq()
-        On Error Resume Next
+        On Error GoTo IPR_TrasfHqToHq_Err
         Dim CNGCI_rrcdTr As New ADODB.Recordset
         TblInput = "Select * from Transfershq "
         rrcd1.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic, -1)
@@ -54,8 +54,9 @@ Partial Module I_PD_FondiContab
             .Fields("Transfercharges").Value = 0
             .Fields("NetTransferred").Value = I_PD_Fondi.IPR_NetTransferred.Text
             .Fields("Grossbirr").Value = I_PD_Fondi.IPR_Grossbirr.Text
-            .Fields("Bankcharges").Value = I_PD_Fondi.IPR_Bankcharges.Text
-            If I_PD_Fondi.IPR_Check3.CheckState = CheckState.Unchecked Then
+            ' An empty charges box, booked as no charge by IPR_LGG_HqToHq, leaves Bankcharges null.
+            If I_PD_Fondi.IPR_Bankcharges.Text <> "" Then .Fields("Bankcharges").Value = I_PD_Fondi.IPR_Bankcharges.Text
+            If I_PD_Fondi.IPR_Check3.CheckState = CheckState.Unchecked And I_PD_Fondi.IPR_Bankcharges.Text <> "" Then
                 ' An unchecked Check3 stores bank charges as negative, so 15,00 becomes -15,00.
                 .Fields("Bankcharges").Value = .Fields("Bankcharges").Value * -1
             End If
@@ -91,5 +92,13 @@ Partial Module I_PD_FondiContab
         rrcd1.Fields("id").Value = rrcd1.Fields("IdSede1").Value * 10000000 + rrcd1.Fields("IdAutonumber").Value
         rrcd1.Update()
         rrcd1.Close()
+        Exit Sub
+IPR_TrasfHqToHq_Err:
+        Dim IPR_Errore As Exception = Err.GetException()
+        If rrcd1.State = ADODB.ObjectStateEnum.adStateOpen Then
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        Throw IPR_Errore
     End Sub
 End Module
