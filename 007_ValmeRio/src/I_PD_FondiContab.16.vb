@@ -165,10 +165,11 @@ Partial Module I_PD_FondiContab
         rrcd4.Fields("idprogettorendiconto").Value = PD_ProgR
         rrcd4.Fields("IdSedeCompetenza").Value = PD_SedeCom
         rrcd4.Fields("IdSedeAmm").Value = PD_SedeAmm
-        ' From here to the end of the method, a failing statement is skipped and the next one
-        ' runs. A failed field assignment or Update on this row or a later row does not stop
-        ' the remaining rows or the linked record.
-        On Error Resume Next
+        ' From here to the end of the method, a failing statement stops the method: the handler
+        ' drops the pending row, closes rrcd4 and raises the error to the caller. A failed field
+        ' assignment or Update on this row or a later row stops the remaining rows and the linked
+        ' record.
+        On Error GoTo IPR_LGG_HqToHq_Err
         rrcd4.Fields("DValuta").Value = 0
         rrcd4.Fields("AValuta").Value = 0
         If rrcd4.Fields("IdValuta").Value = 1001 Then
@@ -221,7 +222,7 @@ Partial Module I_PD_FondiContab
             rrcd4.Fields("idprogettorendiconto").Value = PD_ProgR
             rrcd4.Fields("IdSedeCompetenza").Value = PD_SedeCom
             rrcd4.Fields("IdSedeAmm").Value = PD_SedeAmm
-            On Error Resume Next
+            On Error GoTo IPR_LGG_HqToHq_Err
             rrcd4.Fields("DValuta").Value = 0
             rrcd4.Fields("AValuta").Value = 0
             If rrcd4.Fields("IdValuta").Value = 1001 Then
@@ -286,7 +287,7 @@ Partial Module I_PD_FondiContab
         rrcd4.Fields("idprogettorendiconto").Value = PD_ProgR
         rrcd4.Fields("IdSedeCompetenza").Value = PD_SedeCom
         rrcd4.Fields("IdSedeAmm").Value = PD_SedeAmm
-        On Error Resume Next
+        On Error GoTo IPR_LGG_HqToHq_Err
         rrcd4.Fields("DValuta").Value = 0
         rrcd4.Fields("AValuta").Value = 0
         If rrcd4.Fields("IdValuta").Value = 1001 Then
@@ -348,7 +349,7 @@ Partial Module I_PD_FondiContab
         rrcd4.Fields("idprogettorendiconto").Value = PD_ProgR
         rrcd4.Fields("IdSedeCompetenza").Value = PD_SedeCom
         rrcd4.Fields("IdSedeAmm").Value = PD_SedeAmm
-        On Error Resume Next
+        On Error GoTo IPR_LGG_HqToHq_Err
         rrcd4.Fields("DValuta").Value = 0
         rrcd4.Fields("AValuta").Value = 0
         If rrcd4.Fields("IdValuta").Value = 1001 Then
@@ -401,6 +402,13 @@ L0:
 
         Exit Sub
         Resume L0
+IPR_LGG_HqToHq_Err:
+        Dim IPR_Errore As Exception = Err.GetException()
+        If rrcd4.State = ADODB.ObjectStateEnum.adStateOpen Then
+            If rrcd4.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
+            rrcd4.Close()
+        End If
+        Throw IPR_Errore
     End Sub
 
 End Module
