@@ -87,7 +87,7 @@ Partial Module I_PD_FondiContab
             PD_SedeCom = Sede_progetto(PD_ProgR)
         End If
 
-        On Error Resume Next
+        On Error GoTo Errore
 
         ' Both rate checks run before AggiornaProgressivoPrimaNota, so a non-numeric rate exits
         ' without drawing a transaction number or writing any row.
@@ -179,8 +179,8 @@ Partial Module I_PD_FondiContab
         If IsNt(PD_SedeAmm) Then PD_SedeAmm = PD_SedeCom
         rrcd4.Fields("IdSedeAmm").Value = PD_SedeAmm
 
-        On Error Resume Next
-        On Error Resume Next
+        On Error GoTo Errore
+        On Error GoTo Errore
         rrcd4.Fields("DValuta").Value = 0
         rrcd4.Fields("AValuta").Value = 0
         ' For currency 1001, transaction-currency amounts are copied from the already normalised
@@ -268,7 +268,7 @@ Partial Module I_PD_FondiContab
         If IsNt(PD_SedeAmm) Then PD_SedeAmm = PD_SedeCom
         rrcd4.Fields("IdSedeAmm").Value = PD_SedeAmm
 
-        On Error Resume Next
+        On Error GoTo Errore
         rrcd4.Fields("DValuta").Value = 0
         rrcd4.Fields("AValuta").Value = 0
         If rrcd4.Fields("IdValuta").Value = 1001 Then
@@ -292,6 +292,7 @@ Partial Module I_PD_FondiContab
         Call CreaViewes_14.P_AggiornaLoco(NumeroTransazione, Id_SedeGlobale)
 Uscita:
         On Error Resume Next
+        rrcd4.CancelUpdate()
         rrcd4.Close()
         Exit Sub
 
