@@ -10,7 +10,7 @@ Partial Module I_PD_FondiContab
         End If
 
         ' Amount received is gross minus bank charges, e.g. 1000 - 25 = 975.
-        I_PD_Fondi.TONGReceived.Text = CDbl(I_PD_Fondi.TONGGrossBirr.Text) + 0 - (CDbl(I_PD_Fondi.TONGBankcharges.Text) + 0)
+        I_PD_Fondi.TONGReceived.Text = CDbl(I_PD_Fondi.TONGGrossBirr.Text) + 0 - (If(IsNt(I_PD_Fondi.TONGBankcharges.Text), 0, CDbl(I_PD_Fondi.TONGBankcharges.Text)) + 0)
         ' The converted received value is received divided by the rate and rounded to 2 places,
         ' e.g. 975 / 10 = 97.50.
         TONGC_Received = CDbl(I_PD_Fondi.TONGReceived.Text) / CDbl(I_PD_Fondi.TONGExcRate_C.Text)
@@ -113,8 +113,8 @@ Partial Module I_PD_FondiContab
         End If
         rrcd4.Fields("IdSedeAmm").Value = PD_SedeAmmDiv
 
-        ' From here to the end of the sub, errors are ignored and execution carries on, so a
-        ' failing field or Update no longer reaches Err_Registra.
+        ' While the optional value fields are set, errors are ignored and execution carries on;
+        ' the Err_Registra handler is restored right after them in each row.
         On Error Resume Next
         rrcd4.Fields("DValuta").Value = 0
         rrcd4.Fields("AValuta").Value = 0
@@ -124,6 +124,7 @@ Partial Module I_PD_FondiContab
         End If
         rrcd4.Fields("DValuta").Value = rrcd4.Fields("importodepositi").Value * 0
         rrcd4.Fields("AValuta").Value = rrcd4.Fields("importoprelievi").Value * 0
+        On Error GoTo Err_Registra
 
         ' The rate is read once from the first row's currency, report date and reporting project;
         ' rows 2 and 3 share these and reuse it.
@@ -209,6 +210,7 @@ Partial Module I_PD_FondiContab
         End If
         rrcd4.Fields("DValuta").Value = rrcd4.Fields("importodepositi").Value * 0
         rrcd4.Fields("AValuta").Value = rrcd4.Fields("importoprelievi").Value * 0
+        On Error GoTo Err_Registra
 
         rrcd4.Fields("Darerendiconto").Value = rrcd4.Fields("importodepositi").Value * InfoIRR
         rrcd4.Fields("AvereRendiconto").Value = rrcd4.Fields("importoprelievi").Value * InfoIRR
@@ -292,6 +294,7 @@ Partial Module I_PD_FondiContab
         End If
         rrcd4.Fields("DValuta").Value = rrcd4.Fields("importodepositi").Value * 0
         rrcd4.Fields("AValuta").Value = rrcd4.Fields("importoprelievi").Value * 0
+        On Error GoTo Err_Registra
 
         rrcd4.Fields("Darerendiconto").Value = rrcd4.Fields("importodepositi").Value * InfoIRR
         rrcd4.Fields("AvereRendiconto").Value = rrcd4.Fields("importoprelievi").Value * InfoIRR
@@ -300,7 +303,10 @@ Partial Module I_PD_FondiContab
         rrcd4.Fields("Dividi").Value = 1
         rrcd4.Update()
 L0:
-        rrcd4.Close()
+        If rrcd4.State = ADODB.ObjectStateEnum.adStateOpen Then
+            If rrcd4.EditMode = ADODB.EditModeEnum.adEditAdd Then rrcd4.CancelUpdate()
+            rrcd4.Close()
+        End If
 
         P_AggiornaLoco(C_NumeroTR, Id_SedeGlobale)
         Exit Sub
