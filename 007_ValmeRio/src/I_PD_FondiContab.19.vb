@@ -7,15 +7,15 @@ Partial Module I_PD_FondiContab
     Sub TONG_LggPrToOngStorni()
 
         If PD_ProgR = PD_ProgR Then Exit Sub
-        On Error Resume Next
+        On Error GoTo errore1
 
 
         ' The office fields are looked up only when PD_ProgR is set and above 10000001; otherwise
         ' they keep whatever values they already held.
         If IsNt(PD_ProgR) = False And PD_ProgR > 10000001 Then PD_SedeComDiv = Sede_progetto(PD_ProgR)
         If IsNt(PD_ProgR) = False And PD_ProgR > 10000001 Then PD_SedeCom = Sede_progetto(PD_ProgR)
-        ' If the text is not numeric, CDec fails and, under On Error Resume Next, TONGC_Received
-        ' keeps its previous value.
+        ' If the text is not numeric, CDec fails and the routine goes to the error handler before
+        ' any row is written.
         TONGC_Received = CDec(I_PD_Fondi.TONGNetTransferred.Text)
 
 
@@ -115,10 +115,11 @@ Partial Module I_PD_FondiContab
         rrcd4.Fields("DValuta").Value = rrcd4.Fields("importodepositi").Value * 0
         rrcd4.Fields("AValuta").Value = rrcd4.Fields("importoprelievi").Value * 0
         Dim Tassocambio As Decimal
-        ' The rate is fetched once, from this row's currency, date and project, and is reused for
-        ' all four rows, including the two booked in PD_Val. Example: a rate of 0.02 on
+        ' The rate is fetched from this row's currency, date and project and is reused for the
+        ' second row; the two rows booked in PD_Val fetch their own rate. Example: a rate of 0.02 on
         ' importodepositi 1000 gives Darerendiconto 20, and TassoCambio is stored as the inverse,
         ' 50.
+        On Error GoTo errore1
         Tassocambio = F_TassoPd(StringaValuta(rrcd4.Fields("IdValuta").Value), CDate(rrcd4.Fields("DataReport").Value), CDbl(rrcd4.Fields("idprogettorendiconto").Value))
         rrcd4.Fields("Darerendiconto").Value = rrcd4.Fields("importodepositi").Value * (Tassocambio)
         rrcd4.Fields("AvereRendiconto").Value = rrcd4.Fields("importoprelievi").Value * (Tassocambio)
@@ -207,6 +208,7 @@ Partial Module I_PD_FondiContab
         rrcd4.Update()
         ' From here on the rows carry the second transaction number. Only this number is passed to
         ' P_AggiornaLoco at the end.
+        On Error GoTo errore1
         origine = CDbl(I_PD_Fondi.TONGNumTr_S.Text)
         rrcd4.AddNew()
         rrcd4.Fields("idprogetto").Value = 10000001
@@ -280,6 +282,8 @@ Partial Module I_PD_FondiContab
         End If
         rrcd4.Fields("DValuta").Value = rrcd4.Fields("importodepositi").Value * 0
         rrcd4.Fields("AValuta").Value = rrcd4.Fields("importoprelievi").Value * 0
+        On Error GoTo errore1
+        Tassocambio = F_TassoPd(StringaValuta(rrcd4.Fields("IdValuta").Value), CDate(rrcd4.Fields("DataReport").Value), CDbl(rrcd4.Fields("idprogettorendiconto").Value))
         rrcd4.Fields("Darerendiconto").Value = rrcd4.Fields("importodepositi").Value * (Tassocambio)
         rrcd4.Fields("AvereRendiconto").Value = rrcd4.Fields("importoprelievi").Value * (Tassocambio)
 
@@ -378,6 +382,8 @@ esci:
         Exit Sub
 errore1:
         MsgBox(Err.Description)
+        ' A pending row would keep rrcd4 open.
+        If rrcd4.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd4.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
         Resume esci
     End Sub
 End Module
