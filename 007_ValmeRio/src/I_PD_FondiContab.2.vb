@@ -4,6 +4,7 @@ Partial Module I_PD_FondiContab
         ' CLng throws on non-numeric text, so only a whole number reaches the query.
         TblInput = "Select * from Transfershq where numerotransazione =" & CStr(CLng(I_PD_Fondi.IDNumTr.Text))
         rrcd1.Open(TblInput, cn, 1, 2)
+        Try
 
         ' With no matching transfer a new record is added; otherwise the existing one is
         ' overwritten.
@@ -47,7 +48,10 @@ Partial Module I_PD_FondiContab
         rrcd1.Fields("id").Value = rrcd1.Fields("IdSede1").Value * 10000000 + rrcd1.Fields("IdAutonumber").Value
         rrcd1.Update()
 
-        Close_rrcd()
+        Finally
+            If rrcd1.EditMode <> 0 Then rrcd1.CancelUpdate()
+            Close_rrcd()
+        End Try
 
     End Sub
 End Module
