@@ -7,6 +7,7 @@ Partial Module I_PD_FondiContab
 	''' </summary>
 	Public Sub TONG_LggDiffCambi()
 Dim Pronumero1 As Double
+Dim InTransazione As Boolean = False
 
 ' Only project ids above 10000000 look up their office of competence. Otherwise PD_SedeComDiv
 ' keeps whatever value it already held.
@@ -14,7 +15,7 @@ If IsNt(PD_ProgR) = False And PD_ProgR > 10000000 Then
         PD_SedeComDiv = Sede_progetto(PD_ProgR)
     End If
 
-On Error Resume Next
+On Error GoTo err_Carica
 
 	' Pronumero1 receives the next first-note number. Both rows carry it and the form shows it,
 	' which ties the pair into one transaction.
@@ -30,6 +31,8 @@ If IsNumeric(I_PD_Fondi.TONGDiffCCambiati.Text) = True Then
 ' This recordset is opened only to add rows through AddNew.
 TblOutput = "select * from partitadoppia where idtransazione =0"
 
+cn.BeginTrans()
+InTransazione = True
 rrcd4.Open(TblOutput, cn, ADODB.CursorTypeEnum.adOpenKeyset,
                               ADODB.LockTypeEnum.adLockPessimistic)
 
@@ -108,6 +111,8 @@ rrcd4.Fields("IsoValuta").Value = C_valR
 rrcd4.Fields("TassoCambio").Value = 1
 rrcd4.Fields("Dividi").Value = 1
 
+On Error GoTo err_Carica
+
             rrcd4.Update()
 
             rrcd4.AddNew()
@@ -167,6 +172,8 @@ rrcd4.Fields("Dividi").Value = 1
 
 
             rrcd4.Close()
+            cn.CommitTrans()
+            InTransazione = False
 
 
                 I_PD_Fondi.TONGNumTr_D.Text = Pronumero1
@@ -182,6 +189,12 @@ Fine:
 
 err_Carica:
         MsgBox(Err.Description)
+        If rrcd4.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            If rrcd4.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
+            rrcd4.Close()
+        End If
+        ' The first row is undone too, so it is not left without its counterpart.
+        If InTransazione Then cn.RollbackTrans()
         Resume Fine
     End Sub
 
@@ -199,7 +212,7 @@ err_Carica:
         rrcd1.AddNew()
 
     With rrcd1
-            On Error Resume Next
+            On Error GoTo err_Salva
 
 
             .Fields.Item("Iddate").Value = I_PD_Fondi.TONGIddate.Text
@@ -257,13 +270,23 @@ err_Carica:
         rrcd1.Close()
 
         ' Every row with a null ID gets office * 10000000 + autonumber, for example office 3 and
-        ' autonumber 42 give ID 30000042. The statement covers the whole table, not only the new
-        ' row.
+        ' autonumber 42 give ID 30000042. The statement covers every such row of this office, not
+        ' only the new row.
         cn.Execute("Update Transfershq set " &
                    "ID = " & (Id_SedeGlobale * 10000000) & " + " &
-                   "IdAutonumber  where id is null")
+                   "IdAutonumber  where id is null and IdSede1 = " & Id_SedeGlobale)
 
     End If
+        Exit Sub
+
+err_Salva:
+        Dim nErr As Integer = Err.Number
+        Dim sDesc As String = Err.Description
+        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        Err.Raise(nErr, , sDesc)
 
     End Sub
 
@@ -333,6 +356,7 @@ err_Carica:
 
         End With
 
+        On Error GoTo err_Salva
         rrcd1.Update()
         ' IdAutonumber is read after the first Update, so the value assigned on insert is
         ' available. A second Update then stores the ID.
@@ -340,6 +364,16 @@ err_Carica:
         
         rrcd1.Update()
         rrcd1.Close()
+        Exit Sub
+
+err_Salva:
+        Dim nErr As Integer = Err.Number
+        Dim sDesc As String = Err.Description
+        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        Err.Raise(nErr, , sDesc)
 
     End Sub
 
