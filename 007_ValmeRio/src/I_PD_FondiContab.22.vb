@@ -12,8 +12,9 @@ Partial Module I_PD_FondiContab
             I_PD_Variabili.PD_SedeCom = Sede_progetto(I_PD_Variabili.PD_ProgR)
         End If
 
-        ' An empty net amount stops here, before it is used as a divisor.
-        If IsNt(I_PD_Fondi.THqHqNetTransferred.Text) = True Then Exit Sub
+        ' An empty, zero or non-numeric net amount, or a non-numeric gross amount, stops here,
+        ' before either is used in the division.
+        If IsNt(I_PD_Fondi.THqHqNetTransferred.Text) = True OrElse IsNumeric(I_PD_Fondi.THqHqNetTransferred.Text) = False OrElse IsNumeric(I_PD_Fondi.THqHqGrossbirr.Text) = False OrElse CDbl(I_PD_Fondi.THqHqNetTransferred.Text) = 0 Then Exit Sub
         ' Rate is gross divided by net, rounded to 6 places. Example: 57,500 / 1,000 = 57.5. Any
         ' value typed into the rate field is replaced here.
         I_PD_Fondi.THqHqExchangeRate.Text = Math.Round(I_PD_Fondi.THqHqGrossbirr.Text / I_PD_Fondi.THqHqNetTransferred.Text, 6)
@@ -48,6 +49,8 @@ Partial Module I_PD_FondiContab
         ' The filter on idtransazione 0 opens the table only to add rows. Cursor 1 and lock 2 are
         ' ADO's keyset cursor and pessimistic locking.
         TblOutput = "select * from partitadoppia where idtransazione =0"
+        cn.BeginTrans()
+        On Error GoTo ErrScrittura
         rrcd4.Open(TblOutput, cn, 1, 2)
 
 
@@ -103,9 +106,9 @@ Partial Module I_PD_FondiContab
         rrcd4!idprogettorendiconto = I_PD_Variabili.PD_ProgR
         rrcd4!IdSedeCompetenza = I_PD_Variabili.PD_SedeCom
         rrcd4!IdSedeAmm = I_PD_Variabili.PD_SedeAmm
-        ' From here on, a failing statement is skipped and the next one runs. The posting
-        ' therefore continues even if a single field assignment fails.
-        On Error Resume Next
+        ' From here on, a failing statement stops the posting and the rows written so far are
+        ' undone.
+        On Error GoTo ErrScrittura
         rrcd4!DValuta = 0
         rrcd4!AValuta = 0
         ' For currency 1001 the local columns are overwritten with the converted columns, so both
@@ -182,7 +185,7 @@ Partial Module I_PD_FondiContab
         rrcd4!IdSedeCompetenza = I_PD_Variabili.PD_SedeCom
         rrcd4!IdSedeAmm = I_PD_Variabili.PD_SedeAmm
 
-        On Error Resume Next
+        On Error GoTo ErrScrittura
         rrcd4!DValuta = 0
         rrcd4!AValuta = 0
         If rrcd4!IdValuta = 1001 Then
@@ -234,7 +237,7 @@ Partial Module I_PD_FondiContab
             rrcd4!idprogettorendiconto = I_PD_Variabili.PD_ProgR
             rrcd4!IdSedeCompetenza = I_PD_Variabili.PD_SedeCom
             rrcd4!IdSedeAmm = I_PD_Variabili.PD_SedeAmm
-            On Error Resume Next
+            On Error GoTo ErrScrittura
             rrcd4!DValuta = 0
             rrcd4!AValuta = 0
             If rrcd4!IdValuta = 1001 Then
@@ -299,7 +302,7 @@ Partial Module I_PD_FondiContab
         rrcd4!idprogettorendiconto = I_PD_Variabili.PD_ProgR
         rrcd4!IdSedeCompetenza = I_PD_Variabili.PD_SedeCom
         rrcd4!IdSedeAmm = I_PD_Variabili.PD_SedeAmm
-        On Error Resume Next
+        On Error GoTo ErrScrittura
         rrcd4!DValuta = 0
         rrcd4!AValuta = 0
         If rrcd4!IdValuta = 1001 Then
@@ -366,7 +369,7 @@ Partial Module I_PD_FondiContab
         rrcd4!idprogettorendiconto = I_PD_Variabili.PD_ProgR
         rrcd4!IdSedeCompetenza = I_PD_Variabili.PD_SedeCom
         rrcd4!IdSedeAmm = I_PD_Variabili.PD_SedeAmm
-        On Error Resume Next
+        On Error GoTo ErrScrittura
         rrcd4!DValuta = 0
         rrcd4!AValuta = 0
 
@@ -386,6 +389,8 @@ Partial Module I_PD_FondiContab
 
 
         rrcd4.Close()
+        cn.CommitTrans()
+        On Error Resume Next
 
         I_PD_Fondi.THqHqNrTr.Text = P_codiceInserito
 
@@ -419,6 +424,16 @@ L0:
         End With
         Exit Sub
         Resume L0
+
+ErrScrittura:
+        ' A failing statement while the rows are written lands here: the pending row is
+        ' discarded and the rows already written are undone.
+        If rrcd4.State = 1 Then
+            If rrcd4.EditMode <> 0 Then rrcd4.CancelUpdate()
+            rrcd4.Close()
+        End If
+        cn.RollbackTrans()
+        MsgBox(Err.Description)
 
     End Sub
 
