@@ -2,11 +2,12 @@ Partial Module I_PD_FondiContab
 
     Sub THqHqLSalva_THqToHq()
 
-        ' A failing assignment is skipped and the record is still saved.
-        On Error Resume Next
+        ' A failing step stops the save, the pending record is discarded and the error is shown.
+        On Error GoTo ErrSalva
 
 
         Dim TblRificaricassa As New ADODB.Recordset
+        Dim Invertito As Boolean = False
         TblInput = "Select * from Transfershq "
         rrcd1.Open(TblInput, cn, 1, 2)
 
@@ -21,12 +22,13 @@ Partial Module I_PD_FondiContab
             ' Flips net and gross on the form before they are copied, so the record stores them
             ' negated.
             THqHqInvertiSegno()
+            Invertito = True
             .Fields("Iddate").Value = I_PD_Fondi.THqHqIdDate.Text 'cont aperto
             .Fields("grossTransferred").Value = I_PD_Fondi.THqHqNetTransferred.Text
             .Fields("Transfercharges").Value = 0
             .Fields("NetTransferred").Value = I_PD_Fondi.THqHqNetTransferred.Text
             .Fields("Grossbirr").Value = I_PD_Fondi.THqHqGrossbirr.Text
-            .Fields("Bankcharges").Value = I_PD_Fondi.THqHqBankcharges.Text
+            If Not IsNt(I_PD_Fondi.THqHqBankcharges.Text) Then .Fields("Bankcharges").Value = I_PD_Fondi.THqHqBankcharges.Text
             If I_PD_Fondi.THqHqCheck3.CheckState = CheckState.Unchecked Then
                 ' With the box unticked, bank charges are stored with their sign reversed.
                 .Fields("Bankcharges").Value = .Fields("Bankcharges").Value * -1
@@ -67,7 +69,14 @@ Partial Module I_PD_FondiContab
         rrcd1.Update()
         ' The second flip returns the form to the amounts as entered, rounded to two decimals.
         THqHqInvertiSegno()
+        Invertito = False
 
+        Close_rrcd()
+        Exit Sub
+ErrSalva:
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
+        If Invertito Then THqHqInvertiSegno()
+        If rrcd1.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
         Close_rrcd()
     End Sub
     ''' <summary>
