@@ -150,7 +150,7 @@ Partial Module I_PD_FondiContab
         If I_PD_Fondi.TLHQCheck3.CheckState = CheckState.Checked Then rrcd4!Description = I_PD_Fondi.TLHQDescription.Text
         rrcd4!Ref_Nr = ""
         ' The transit row takes the received amount as a deposit. Together with the charge row it
-        ' matches the bank withdrawal. Example: 990 + 10 = 1000.
+        ' matches the bank withdrawal. Example: 990 + 10 = 1000. With no charge it takes the gross.
         rrcd4!idconto = F_ContoInviiTraloco()
         rrcd4!IdGruppo = Conto_Collegato(rrcd4!idconto)
         rrcd4!IdValuta = I_PD_Variabili.PD_Val
@@ -164,6 +164,7 @@ Partial Module I_PD_FondiContab
 
         If I_PD_Variabili.PD_Val <> 1001 Then
             rrcd4!importodepositi = I_PD_Fondi.TLHQReceived.Text
+            If IsNothing.IsNt(I_PD_Fondi.TLHQBankcharges.Text) Then rrcd4!importodepositi = I_PD_Fondi.TLHQGrossbirr.Text
         Else
             ' Transferred minus charge equals received, or the full net when no charge was
             ' entered.
