@@ -1,8 +1,9 @@
 Partial Module I_PD_FondiContab
     Sub TLHQ_SalvaTrHq()
 
-        On Error Resume Next
+        On Error GoTo ERR_SALVA
         Dim rsTr As ADODB.Recordset
+        Dim Invertito As Boolean = False
         rsTr = New ADODB.Recordset
 
         'modulouniversale che si attiva solo con il modulo contabilita
@@ -25,13 +26,14 @@ Partial Module I_PD_FondiContab
             ' Paired with the call after the save; the form values below are read between the two
             ' calls, so keep both calls and their order.
             TLHQInvertiSegno()
+            Invertito = True
             .Fields("Iddate").Value = I_PD_Fondi.TLHQIddate.Text
             ' Gross is taken from the net value because transfer charges are always written as 0.
             .Fields("GrossTransferred").Value = I_PD_Fondi.TLHQNetTransferred.Text
             .Fields("Transfercharges").Value = 0
             .Fields("NetTransferred").Value = I_PD_Fondi.TLHQNetTransferred.Text
             .Fields("Grossbirr").Value = I_PD_Fondi.TLHQGrossbirr.Text
-            .Fields("Bankcharges").Value = I_PD_Fondi.TLHQBankcharges.Text
+            If Not IsNothing.IsNt(I_PD_Fondi.TLHQBankcharges.Text) Then .Fields("Bankcharges").Value = I_PD_Fondi.TLHQBankcharges.Text
             ' An unchecked box stores bank charges as negative, e.g. 25 becomes -25.
             If I_PD_Fondi.TLHQCheck3.CheckState = CheckState.Unchecked Then .Fields("Bankcharges").Value = .Fields("Bankcharges").Value * -1
             .Fields("Received").Value = I_PD_Fondi.TLHQReceived.Text
@@ -63,6 +65,17 @@ Partial Module I_PD_FondiContab
         rrcd1.Fields("id").Value = (rrcd1.Fields("IdSede1").Value * 10000000) + rrcd1.Fields("IdAutonumber").Value
         rrcd1.Update()
         TLHQInvertiSegno()
+        Invertito = False
+        Close_rrcd()
+        Exit Sub
+
+ERR_SALVA:
+        MsgBox(Err.Description)
+        Resume ANNULLA_SALVA
+ANNULLA_SALVA:
+        On Error Resume Next
+        rrcd1.CancelUpdate()
+        If Invertito Then TLHQInvertiSegno()
         Close_rrcd()
 
 
@@ -72,6 +85,7 @@ Partial Module I_PD_FondiContab
         Dim NumeroTR As Double
         Dim Kstringa As String
         Dim KForza As Decimal
+        Dim InTransazione As Boolean = False
         TCOM_VBank = 0
         ' Only projects above 10000001 get their own site; 10000001 is the project written on both
         ' journal rows.
@@ -79,16 +93,18 @@ Partial Module I_PD_FondiContab
             PD_SedeCom = Sede_progetto(PD_ProgR)
         End If
 
-        On Error Resume Next
+        On Error GoTo ERR_TESTOBUTTON
         ' These checks run before a transaction number is taken, so bad rate input uses no number.
         If Not IsNumeric(I_PD_Fondi.TCOMExchangeRate.Text) Then Exit Sub
         If Not IsNumeric(I_PD_Fondi.TCOMExcRate_C.Text) Then Exit Sub
-        ' The number is taken and shown before either row is written; both rows share it.
+        ' The number is taken before either row is written and announced once both are stored;
+        ' both rows share it.
         Call AggiornaProgressivoPrimaNota(NumeroTR)
         I_PD_Fondi.TCOMNumTr_S.Text = NumeroTR
-        MsgBox(S_InfoRcdNr() & NumeroTR)
         ' Opened only to append the two journal rows.
         TblOutput = "select * from partitadoppia where idtransazione =0"
+        cn.BeginTrans()
+        InTransazione = True
         Call rrcd4.Open(TblOutput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         'la numerazione non è gestita dai programmi ma manualment
         rrcd4.AddNew()     'aggiungo record array
@@ -146,7 +162,7 @@ Partial Module I_PD_FondiContab
         ' just above, and the global itself is changed for later calls.
         If IsNothing.IsNt(PD_SedeAmm) = True Then PD_SedeAmm = PD_SedeCom
         rrcd4.Fields("IdSedeAmm").Value = PD_SedeAmm
-        On Error Resume Next       ' conteggio in euro
+        On Error GoTo ERR_TESTOBUTTON       ' conteggio in euro
 
         rrcd4.Fields("DValuta").Value = 0  'valutaestera
         rrcd4.Fields("AValuta").Value = 0  'valutaestera
@@ -172,7 +188,7 @@ Partial Module I_PD_FondiContab
         rrcd4.Fields("AvereRendiconto").Value = rrcd4.Fields("importoprelievi").Value * KForza  'forzatura da importo a Drareredivisa
         rrcd4.Fields("IsoValuta").Value = C_valR
         ' Example: KForza 0.025 gives TassoCambio 40. A KForza of 0 makes this Decimal division
-        ' raise, and under Resume Next the field is left unset.
+        ' raise, and the handler below discards both rows.
         rrcd4.Fields("TassoCambio").Value = 1 / KForza  ' valuta rispetto alla lira se tasso =0
         rrcd4.Fields("Dividi").Value = 1      'riferimemto tasso
         ' fine scrittura valuta estera
@@ -236,7 +252,7 @@ Partial Module I_PD_FondiContab
         If IsNothing.IsNt(PD_SedeAmm) = True Then PD_SedeAmm = PD_SedeCom
         rrcd4.Fields("IdSedeAmm").Value = PD_SedeAmm
 
-        On Error Resume Next       ' conteggio in euro
+        On Error GoTo ERR_TESTOBUTTON       ' conteggio in euro
         rrcd4.Fields("DValuta").Value = 0  'valutaestera
         rrcd4.Fields("AValuta").Value = 0  'valutaestera
 
@@ -258,18 +274,27 @@ Partial Module I_PD_FondiContab
         rrcd4.Update()     'registro il record
 
         rrcd4.Close()
+        cn.CommitTrans()
+        InTransazione = False
 
         I_PD_Fondi.TCOMNumTr_S.Text = NumeroTR
+        MsgBox(S_InfoRcdNr() & NumeroTR)
         ' Refreshed only after both rows are stored under the same number.
         CreaViewes_14.P_AggiornaLoco(NumeroTR, Id_SedeGlobale)
 L0:
         Exit Sub
 
-' This handler covers only the project-site lookup, because the On Error Resume Next above the
-' currency checks replaces it for the rest of the routine.
+' This handler covers the whole routine; once the journal rows are being written it also
+' discards them.
 ERR_TESTOBUTTON:
         MsgBox(Err.Description)
+        If InTransazione Then Resume L1
         Resume L0
+L1:
+        On Error Resume Next
+        rrcd4.CancelUpdate()
+        rrcd4.Close()
+        cn.RollbackTrans()
 
     End Sub
 End Module
