@@ -8,7 +8,7 @@ Partial Module I_PD_FondiContab
         ' The competence site is only taken from the project when a project above 10000001 is set.
         If IsNt(PD_ProgR) = False And PD_ProgR > 10000001 Then PD_SedeComDiv = Sede_progetto(PD_ProgR)
 
-        On Error Resume Next
+        On Error GoTo Trap
 
         ' d1 is filled and shown on the form before the amount is validated, so the form shows a
         ' number even when the checks below exit without writing a line.
@@ -20,6 +20,7 @@ Partial Module I_PD_FondiContab
         If IsNt(I_PD_Fondi.TCOMDifCChanged.Text) Then Exit Sub
 
         TblOutput = "select * from partitadoppia where idtransazione =0"
+        cn.BeginTrans()
         rrcd4.Open(TblOutput, cn, 1, 2)
         rrcd4.AddNew()
 
@@ -71,7 +72,7 @@ Partial Module I_PD_FondiContab
 
         rrcd4!IdSedeAmm = PD_SedeAmmDiv
 
-        On Error Resume Next
+        On Error GoTo Trap
 
         rrcd4!DValuta = 0
         rrcd4!AValuta = 0
@@ -141,7 +142,7 @@ Partial Module I_PD_FondiContab
 
         rrcd4!IdSedeAmm = PD_SedeAmmDiv
 
-        On Error Resume Next
+        On Error GoTo Trap
 
         rrcd4!DValuta = 0
         rrcd4!AValuta = 0
@@ -159,6 +160,7 @@ Partial Module I_PD_FondiContab
         rrcd4!Dividi = 1
 
         rrcd4.Update()
+        cn.CommitTrans()
 
         On Error Resume Next
 
@@ -174,7 +176,12 @@ Uscita:
 Trap:
 
         MsgBox(Err.Description)
-        Resume Uscita
+        Resume Annulla
+Annulla:
+        ' Neither line stays written without the other.
+        On Error Resume Next
+        If rrcd4.State <> 0 Then rrcd4.CancelUpdate() : rrcd4.Close()
+        cn.RollbackTrans()
 
     End Sub
 
