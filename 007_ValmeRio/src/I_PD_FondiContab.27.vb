@@ -47,6 +47,7 @@ Partial Module I_PD_FondiContab
         ' The recordset is opened only to append the new lines with AddNew.
         TblOutput = "select * from partitadoppia where idtransazione =0"
         rrcd4.Open(TblOutput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+        On Error GoTo Errore
         rrcd4.AddNew()
         rrcd4.Fields("idprogetto").Value = 10000001
         rrcd4.Fields("dataTransazione").Value = I_PD_Fondi.TCOMIddate.Text
@@ -109,6 +110,10 @@ Partial Module I_PD_FondiContab
         On Error Resume Next
         rrcd4.Fields("DValuta").Value = 0
         rrcd4.Fields("AValuta").Value = 0
+        If rrcd4.Fields("IdValuta").Value = 1001 Then
+            rrcd4.Fields("importodepositi").Value = rrcd4.Fields("eurodepositi").Value
+            rrcd4.Fields("importoprelievi").Value = rrcd4.Fields("europrelievi").Value
+        End If
         ' DValuta and AValuta always end up as 0.
         rrcd4.Fields("DValuta").Value = rrcd4.Fields("importodepositi").Value * 0
         rrcd4.Fields("AValuta").Value = rrcd4.Fields("importoprelievi").Value * 0
@@ -276,6 +281,7 @@ Fine:
 
 Errore:
         MsgBox(Err.Description)
+        If rrcd4.EditMode = ADODB.EditModeEnum.adEditAdd Then rrcd4.CancelUpdate()
 
         Resume Fine
 
