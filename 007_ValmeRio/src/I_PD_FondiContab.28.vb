@@ -3,9 +3,9 @@ Partial Module I_PD_FondiContab
         ' Transfers within the same reporting project write nothing and take no entry numbers.
         If PD_ProgR = PD_ProgRDiv Then Exit Sub
 Salta:
-        ' Under Resume Next, any failing line is passed over and the next one runs, so a failed
-        ' step leaves its field unset and the entries are still saved.
-        On Error Resume Next
+        ' Any failing line jumps to Errore_, which shows the error, cancels the pending row
+        ' and then goes to Torna.
+        On Error GoTo Errore_
         Dim ncCFornitori As Double
         ncCFornitori = F_ContoInvii()
         ' Entries 1 and 4 post to this transit account, and it is refreshed on every call.
@@ -108,9 +108,9 @@ Salta:
             PD_SedeAmmDiv = rrcd4.Fields("IdSedeCompetenza").Value
         End If
 
-        On Error Resume Next
+        On Error GoTo Errore_
         rrcd4.Fields("IdSedeAmm").Value = PD_SedeAmmDiv
-        On Error Resume Next
+        On Error GoTo Errore_
         rrcd4.Fields("DValuta").Value = 0
         rrcd4.Fields("AValuta").Value = 0
         ' For currency 1001, this makes the local columns equal to the euro columns.
@@ -126,8 +126,7 @@ Salta:
         rrcd4.Fields("Darerendiconto").Value = rrcd4.Fields("importodepositi").Value * TCambio
         rrcd4.Fields("AvereRendiconto").Value = rrcd4.Fields("importoprelievi").Value * TCambio
         rrcd4.Fields("IsoValuta").Value = C_valR
-        ' A zero rate makes this division fail, and under Resume Next the field is then left
-        ' unset.
+        ' A zero rate makes this division fail, and the error handler then stops the routine.
         rrcd4.Fields("TassoCambio").Value = 1 / TCambio
         rrcd4.Fields("Dividi").Value = 1
         rrcd4.Update()
@@ -193,7 +192,7 @@ Salta:
             PD_SedeAmmDiv = rrcd4.Fields("IdSedeCompetenza").Value
         End If
         rrcd4.Fields("IdSedeAmm").Value = PD_SedeAmmDiv
-        On Error Resume Next
+        On Error GoTo Errore_
         rrcd4.Fields("DValuta").Value = 0
         rrcd4.Fields("AValuta").Value = 0
         If rrcd4.Fields("IdValuta").Value = 1001 Then
@@ -272,12 +271,12 @@ Salta:
         Else
             rrcd4.Fields("IdSedeCompetenza").Value = PD_SedeCom
         End If
-        On Error Resume Next
+        On Error GoTo Errore_
         If IsNt(PD_SedeAmm) Then
             PD_SedeAmm = rrcd4.Fields("IdSedeCompetenza").Value
         End If
         rrcd4.Fields("IdSedeAmm").Value = PD_SedeAmm
-        On Error Resume Next
+        On Error GoTo Errore_
         rrcd4.Fields("DValuta").Value = 0
         rrcd4.Fields("AValuta").Value = 0
         If rrcd4.Fields("IdValuta").Value = 1001 Then
@@ -354,7 +353,7 @@ Salta:
             PD_SedeAmm = rrcd4.Fields("IdSedeCompetenza").Value
         End If
         rrcd4.Fields("IdSedeAmm").Value = PD_SedeAmm
-        On Error Resume Next
+        On Error GoTo Errore_
         rrcd4.Fields("DValuta").Value = 0
         rrcd4.Fields("AValuta").Value = 0
         If rrcd4.Fields("IdValuta").Value = 1001 Then
@@ -380,7 +379,11 @@ Torna:
         Exit Sub
 Errore_:
         MsgBox(Err.Description)
-        Resume Torna
+        Resume Annulla
+Annulla:
+        On Error Resume Next
+        rrcd4.CancelUpdate()
+        GoTo Torna
     End Sub
 
 End Module
