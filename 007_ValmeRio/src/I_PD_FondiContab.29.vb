@@ -59,6 +59,7 @@ Module I_PD_FondiContab
             .Fields("IdProgettoAdmin").Value = 0
 
         End With
+        On Error GoTo 0
         rrcd1.Update()
         Call Close_rrcd()
         ' Runs after the row is saved so IdAutonumber exists. Every row with a null ID gets its
@@ -117,6 +118,7 @@ Module I_PD_FondiContab
             .Fields("idorigine").Value = PD_SedeAmm
             .Fields("IdDestinazione").Value = PD_SedeAmm
         End With
+        On Error GoTo 0
         Cn_rcd1Update(rrcd1)
         Call Close_rrcd()
         ' Unlike Salva_Carica, this uses Id_SedeGlobale, not each row's idsede1, for every row
