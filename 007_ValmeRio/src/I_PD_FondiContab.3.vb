@@ -107,14 +107,15 @@ unrec:
 
         rrcd4.Fields("IdSedeCompetenza").Value = PD_SedeCom
 
-        ' On Error Resume Next replaces the errore handler for the rest of the method. Only
-        ' failures before this line reach errore. Any later failing assignment, Update or Open is
-        ' skipped, and execution goes on with the next statement.
+        ' On Error Resume Next covers the optional IdSedeAmm, DValuta and AValuta assignments of
+        ' each row. The errore handler is restored right after them, so any other failing
+        ' assignment, Update or Open reaches errore.
         On Error Resume Next
         rrcd4.Fields("IdSedeAmm").Value = PD_SedeAmm
         On Error Resume Next
         rrcd4.Fields("DValuta").Value = 0
         rrcd4.Fields("AValuta").Value = 0
+        On Error GoTo errore
 
 
         ' A negative amount is moved to the opposite column as a positive value, so each column
@@ -249,6 +250,7 @@ unrec:
             On Error Resume Next
             rrcd4.Fields("DValuta").Value = 0
             rrcd4.Fields("AValuta").Value = 0
+            On Error GoTo errore
 
 
             If rrcd4.Fields("europrelievi").Value < 0 Then
@@ -362,6 +364,7 @@ unrec:
             On Error Resume Next
             rrcd4.Fields("DValuta").Value = 0
             rrcd4.Fields("AValuta").Value = 0
+            On Error GoTo errore
 
 
             If rrcd4.Fields("europrelievi").Value < 0 Then
@@ -473,11 +476,13 @@ unrec:
 
             rrcd4.Fields("IdSedeCompetenza").Value = PD_SedeCom
 
+            On Error Resume Next
             rrcd4.Fields("IdSedeAmm").Value = PD_SedeAmm
 
             On Error Resume Next
             rrcd4.Fields("DValuta").Value = 0
             rrcd4.Fields("AValuta").Value = 0
+            On Error GoTo errore
 
 
             If rrcd4.Fields("europrelievi").Value < 0 Then
@@ -583,6 +588,7 @@ unrec:
 
             rrcd4.Fields("IdSedeCompetenza").Value = PD_SedeCom
 
+            On Error Resume Next
             rrcd4.Fields("IdSedeAmm").Value = PD_SedeAmm
             ctipo = rrcd4.Fields("idconto").Value
 
@@ -597,6 +603,7 @@ unrec:
             On Error Resume Next
             rrcd4.Fields("DValuta").Value = 0
             rrcd4.Fields("AValuta").Value = 0
+            On Error GoTo errore
 
             If rrcd4.Fields("europrelievi").Value < 0 Then
                 rrcd4.Fields("eurodepositi").Value = rrcd4.Fields("europrelievi").Value * -1
@@ -728,6 +735,7 @@ unrex:
             On Error Resume Next
             rrcd4.Fields("DValuta").Value = 0
             rrcd4.Fields("AValuta").Value = 0
+            On Error GoTo errore
 
 
             If rrcd4.Fields("europrelievi").Value < 0 Then
@@ -830,11 +838,13 @@ unrex:
 
             rrcd4.Fields("IdSedeCompetenza").Value = PD_SedeCom
 
+            On Error Resume Next
             rrcd4.Fields("IdSedeAmm").Value = PD_SedeAmm
 
             On Error Resume Next
             rrcd4.Fields("DValuta").Value = 0
             rrcd4.Fields("AValuta").Value = 0
+            On Error GoTo errore
 
 
             If rrcd4.Fields("europrelievi").Value < 0 Then
@@ -874,8 +884,8 @@ unrex:
             rrcd4.Fields("Dividi").Value = 1
             rrcd4.Update()
         End If
-' errore resumes here. After an early failure the remaining rows are skipped, but the cursor is
-' still closed and the link record is still written with whatever numbers the text boxes hold.
+' Reached after all rows are written. errore does not come here: it releases the cursors and
+' ends the method, so no further number is registered, announced or linked after a failure.
 rl:
         ' IDNumTr feeds NumeroTransazione1 of the link record: the only number on the 1001 path,
         ' the second transaction's number otherwise.
@@ -915,9 +925,16 @@ rl:
         Close_rrcd()
         Exit Sub
 errore:
-        ' The error text is shown and execution continues at rl.
+        ' The error text is shown, the open cursors are released and the method ends.
         MsgBox(Err.Description)
-        Resume rl
+        Resume fine
+fine:
+        On Error Resume Next
+        rrcd4.CancelUpdate()
+        rrcd4.Close()
+        rrcd3.CancelUpdate()
+        rrcd3.Close()
+        Close_rrcd()
 
 
     End Sub
