@@ -280,8 +280,8 @@ Partial Module I_PD_FondiContab
         ' Start and end of the series are both NrInizio, since one transaction number covers all
         ' four rows.
         P_AggiornaLocoSerie(NrInizio, NrInizio, Id_SedeGlobale)
-' This point is reached both after the rows and from errore, so the link record is still attempted
-' when an earlier step failed.
+' This point is reached only after the rows; errore resumes past the link record at L1, so no link
+' record is attempted when an earlier step failed.
 L0:
         If Not IsNt(NrInizio) Then
             With rrcd3
@@ -313,14 +313,19 @@ L0:
             End With
         End If
         ' These are cleared so the next call does not start from this transaction's numbers.
+L1:
         NrInizio = 0
         NrFine = 0
         Return
 errore:
         MsgBox(Err.Description)
-        ' Resuming at L0 skips any rows not yet written, but still writes the link record and
-        ' clears the counters.
-        Resume L0
+        If rrcd4.State = ObjectStateEnum.adStateOpen Then
+            If rrcd4.EditMode <> EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
+            rrcd4.Close()
+        End If
+        ' Resuming at L1 skips any rows not yet written and the link record, but still clears
+        ' the counters.
+        Resume L1
     End Sub
 
 
