@@ -4,9 +4,9 @@ Partial Module I_PD_FondiContab
 
     Public Sub Fhq_SalvaTrHq()
 
-        ' A failing statement is skipped and the record is still saved, with that field left
-        ' unset.
-        On Error Resume Next
+        ' A failing Open or Update is shown and nothing is saved. Inside the With block a failing
+        ' statement is skipped and the record is still saved, with that field left unset.
+        On Error GoTo Errore
 
  TblInput = "Select * from Transfershq "
 
@@ -37,6 +37,7 @@ Partial Module I_PD_FondiContab
             Importo = Importo * -1
             .Fields!NetTransferred.Value = Importo
 
+            Importo = 0
             Importo = CDec(I_PD_Fondi.FhqGrossbirr.Text + 0)
             Importo = Importo * -1
             .Fields!Grossbirr.Value = Importo
@@ -77,13 +78,20 @@ Partial Module I_PD_FondiContab
         End With
 
 
+        On Error GoTo Errore
         rrcd1.Update()
 
         Close_rrcd()
         ' Runs after Update so the autonumber exists, and fills every row still lacking an ID.
         ' Example: office 3, autonumber 42 gives 30000042.
         cn.Execute("Update Transfershq set ID = idsede1 * 10000000  + IdAutonumber  where id is null")
-
+        Exit Sub
+Errore:
+        MsgBox(Err.Description)
+        If rrcd1.State = ObjectStateEnum.adStateOpen Then
+            If rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
     End Sub
 
 
