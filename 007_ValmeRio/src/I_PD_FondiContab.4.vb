@@ -6,6 +6,7 @@ Partial Module I_PD_FondiContab
         sql = sql & vbCrLf & "where numerotransazione =" & CDbl(I_PD_Fondi.IDLNumTr.Text).ToString(Globalization.CultureInfo.InvariantCulture)
         sql = sql & vbCrLf & " and idsede1 = " & Id_SedeGlobale
         rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+        Try
         ' An existing transfer for this number and office is overwritten; otherwise a new one is
         ' added.
         If rrcd1.EOF = True Then rrcd1.AddNew()
@@ -44,6 +45,9 @@ Partial Module I_PD_FondiContab
         ' 30000125; it needs the first Update to have assigned IdAutonumber.
         rrcd1.Fields("id").Value = (rrcd1.Fields("IdSede1").Value * 10000000) + rrcd1.Fields("IdAutonumber").Value
         rrcd1.Update()
-        Close_rrcd()
+        Finally
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            Close_rrcd()
+        End Try
     End Sub
 End Module
