@@ -89,10 +89,9 @@ Partial Module I_PD_FondiContab
         rrcd4!idprogettorendiconto = PD_ProgR
         rrcd4!IdSedeCompetenza = PD_SedeCom
         rrcd4!IdSedeAmm = PD_SedeAmm
-        ' From here on, On Error Resume Next stays in force for the rest of the procedure. Any
-        ' later field assignment or call that fails is silently skipped, and the row is still
-        ' written by Update.
-        On Error Resume Next
+        ' From here on, any later field assignment or call that fails jumps to GestisciErrore,
+        ' and the row being built is not written by Update.
+        On Error GoTo GestisciErrore
         ' A negative amount is moved to the opposite column as a positive value. For example,
         ' importoprelievi = -50 becomes importodepositi = 50 with importoprelievi = 0. Deposits
         ' are checked before withdrawals. A flip always leaves the other column positive, so the
@@ -120,7 +119,7 @@ Partial Module I_PD_FondiContab
             rrcd4!Badge = N_Badge
         End If
 
-        On Error Resume Next
+        On Error GoTo GestisciErrore
         rrcd4!DValuta = 0
         rrcd4!AValuta = 0
         ' For currency 1001 the local columns mirror the euro columns. This must come after the
@@ -145,7 +144,7 @@ Partial Module I_PD_FondiContab
         rrcd4!AvereRendiconto = rrcd4!importoprelievi * Tasso_di_Cambio
         rrcd4!IsoValuta = xN
         ' TassoCambio stores the inverse of the rate, so a zero rate makes this division fail.
-        ' Under On Error Resume Next the field is then left unset.
+        ' The error then goes to GestisciErrore and this row is not written.
         rrcd4!TassoCambio = 1 / Tasso_di_Cambio
 
         rrcd4!Dividi = 1
@@ -235,7 +234,7 @@ Partial Module I_PD_FondiContab
             rrcd4!Badge = N_Badge
         End If
 
-        On Error Resume Next
+        On Error GoTo GestisciErrore
         rrcd4!DValuta = 0
         rrcd4!AValuta = 0
         If rrcd4!IdValuta = 1001 Then
@@ -319,7 +318,7 @@ Partial Module I_PD_FondiContab
 
             ' ****************   FINE   *******************
             rrcd4!IdSedeCompetenza = PD_SedeCom
-            On Error Resume Next
+            On Error GoTo GestisciErrore
             rrcd4!IdSedeAmm = PD_SedeAmm
             If rrcd4!importodepositi < 0 Then
                 rrcd4!importoprelievi = (rrcd4!importodepositi * -1)
@@ -340,7 +339,7 @@ Partial Module I_PD_FondiContab
             End If
 
 
-            On Error Resume Next
+            On Error GoTo GestisciErrore
             rrcd4!DValuta = 0
             rrcd4!AValuta = 0
             If rrcd4!IdValuta = 1001 Then
@@ -439,13 +438,13 @@ Partial Module I_PD_FondiContab
 
             ' ****************   FINE   *******************
             rrcd4!IdSedeCompetenza = PD_SedeCom
-            On Error Resume Next
+            On Error GoTo GestisciErrore
             rrcd4!IdSedeAmm = PD_SedeAmm
             If F_UsaBadge(rrcd4!idconto) = True Then
                 rrcd4!Badge = N_Badge
             End If
 
-            On Error Resume Next
+            On Error GoTo GestisciErrore
             rrcd4!DValuta = 0
             rrcd4!AValuta = 0
             If rrcd4!IdValuta = 1001 Then
@@ -544,7 +543,7 @@ Partial Module I_PD_FondiContab
         rrcd4!numerotransazione = Nr
         rrcd4!idprogettorendiconto = PD_ProgR
 
-        On Error Resume Next
+        On Error GoTo GestisciErrore
         If rrcd4!importodepositi < 0 Then
             rrcd4!importoprelievi = (rrcd4!importodepositi * -1)
             rrcd4!importodepositi = 0
@@ -568,7 +567,7 @@ Partial Module I_PD_FondiContab
         End If
 
         ' ***************************************************************************************
-        On Error Resume Next
+        On Error GoTo GestisciErrore
         rrcd4!DValuta = 0
         rrcd4!AValuta = 0
         If rrcd4!IdValuta = 1001 Then
@@ -667,7 +666,7 @@ Partial Module I_PD_FondiContab
             rrcd4!Badge = N_Badge
         End If
 
-        On Error Resume Next
+        On Error GoTo GestisciErrore
         rrcd4!DValuta = 0
         rrcd4!AValuta = 0
         If rrcd4!IdValuta = 1001 Then
@@ -690,6 +689,7 @@ Partial Module I_PD_FondiContab
 ' Both the normal path and the error handler's Resume reach this label, so the transfer number is
 ' shown and the link row is written in either case.
 MostraNumero:
+        On Error Resume Next
         MsgBox(S_InfoRcdNr() & Nr)
         P_AggiornaLoco(Nr, Id_SedeGlobale)
 
@@ -718,10 +718,11 @@ MostraNumero:
         rrcd3.Close()
         Close_rrcd()
         Exit Sub
-' Shows the error text and then resumes at MostraNumero. Remaining ledger rows are skipped, but
-' the number message and the link row are still produced.
+' Shows the error text, drops the row being built and then resumes at MostraNumero. Remaining
+' ledger rows are skipped, but the number message and the link row are still produced.
 GestisciErrore:
         MsgBox(Err.Description)
+        If rrcd4.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd4.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
         Resume MostraNumero
     End Sub
 
