@@ -124,6 +124,7 @@ Partial Module I_PD_FondiContab
         If IsNt(CambioD) Then
             CambioD = 1
         End If
+        On Error GoTo Errore_lgg
         ' Reporting amounts are currency amounts times the rate. At a rate of 1.25, a deposit of
         ' 100 gives DaRerendiconto 125, and TassoCambio is stored as the inverse, 0.8.
         rrcd4!DaRerendiconto = rrcd4!importodepositi * CambioD
@@ -218,6 +219,7 @@ Partial Module I_PD_FondiContab
 
         rrcd4!Dvaluta = rrcd4!importodepositi * 0
         rrcd4!AValuta = rrcd4!ImportoPrelievi * 0
+        On Error GoTo Errore_lgg
 
 
         rrcd4!DaRerendiconto = rrcd4!importodepositi * CambioD
@@ -318,6 +320,7 @@ Partial Module I_PD_FondiContab
 
             rrcd4!Dvaluta = rrcd4!importodepositi * 0
             rrcd4!AValuta = rrcd4!ImportoPrelievi * 0
+            On Error GoTo Errore_lgg
 
 
             rrcd4!DaRerendiconto = rrcd4!importodepositi * CambioD
@@ -413,6 +416,7 @@ Partial Module I_PD_FondiContab
 
             rrcd4!Dvaluta = rrcd4!importodepositi * 0
             rrcd4!AValuta = rrcd4!ImportoPrelievi * 0
+            On Error GoTo Errore_lgg
 
             rrcd4!DaRerendiconto = rrcd4!importodepositi * CambioD
             rrcd4!AvereRendiconto = rrcd4!ImportoPrelievi * CambioD
@@ -484,6 +488,7 @@ Partial Module I_PD_FondiContab
             rrcd4!IdSedeAmm = PD_SedeAmm
 
 
+            On Error Resume Next
             If F_UsaContatto(rrcd4!idconto) = True Then rrcd4!IdContatto = PD_Contatto
             If F_UsaBadge(rrcd4!idconto) = True Then
                 rrcd4!IdContatto = 0
@@ -503,6 +508,7 @@ Partial Module I_PD_FondiContab
 
             rrcd4!Dvaluta = rrcd4!importodepositi * 0
             rrcd4!AValuta = rrcd4!ImportoPrelievi * 0
+            On Error GoTo Errore_lgg
 
             rrcd4!DaRerendiconto = rrcd4!importodepositi * CambioD
             rrcd4!AvereRendiconto = rrcd4!ImportoPrelievi * CambioD
@@ -521,6 +527,14 @@ Partial Module I_PD_FondiContab
         Call P_AggiornaLoco(x, Param_sede)
 Fine_lgg:
         Exit Sub
+' A failing field write or Update is shown; the row being built is dropped and no further rows
+' are written.
+Errore_lgg:
+        MsgBox(Err.Description)
+        If rrcd4.State = ObjectStateEnum.adStateOpen Then
+            If rrcd4.EditMode <> EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
+            rrcd4.Close()
+        End If
         Resume Fine_lgg
     End Sub
 
