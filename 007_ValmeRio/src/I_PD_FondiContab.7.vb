@@ -1,9 +1,10 @@
 Partial Module I_PD_FondiContab
 
     Public Sub I_PDTRAggiorna_Lgg()
-        ' An error raised before On Error Resume Next jumps to Gest_Err, which clears it and
-        ' exits. Rows already saved with Update stay saved, and TRNumReg and P_AggiornaLoco at the
-        ' end are skipped.
+        ' An error raised outside the On Error Resume Next stretches, including in any Update,
+        ' jumps to Gest_Err, which shows it, closes the recordset, clears the error and exits. Rows
+        ' already saved with Update stay saved, and TRNumReg and P_AggiornaLoco at the end are
+        ' skipped.
         On Error GoTo Gest_Err
 
         Dim NrOperazione As Double
@@ -100,8 +101,8 @@ Partial Module I_PD_FondiContab
         '''' andiamo a bacare il codice ets e l'eventuale flag per la gestione conti badge
         'verificaimo se forzare il contatto sulla riga
         On Error Resume Next
-        ' On Error Resume Next, set just above, stays active to the end of the method. From here
-        ' any failing statement is skipped and Gest_Err is no longer reached. F_UsaBadge runs
+        ' On Error Resume Next, set just above, stays active until the On Error GoTo Gest_Err set
+        ' before each Update. Until then any failing statement is skipped. F_UsaBadge runs
         ' after F_UsaContatto, so when both hold, the badge wins and IdContatto goes back to 0.
         If F_UsaContatto(rrcd4.Fields("idconto").Value) = True Then rrcd4.Fields("IdContatto").Value = I_PD_Variabili.PD_Contatto
         ''''verifichiamo se usare il contatto come badge
@@ -145,6 +146,7 @@ Partial Module I_PD_FondiContab
         rrcd4.Fields("TassoCambio").Value = 1 / TassoLocoStringa
         rrcd4.Fields("Dividi").Value = 1
 
+        On Error GoTo Gest_Err
         rrcd4.Update()
 
 
@@ -242,6 +244,7 @@ Partial Module I_PD_FondiContab
         rrcd4.Fields("TassoCambio").Value = 1 / TassoLocoStringa
         rrcd4.Fields("Dividi").Value = 1
 
+        On Error GoTo Gest_Err
         rrcd4.Update()
 
 
@@ -345,6 +348,7 @@ Partial Module I_PD_FondiContab
             rrcd4.Fields("TassoCambio").Value = 1 / TassoLocoStringa
             rrcd4.Fields("Dividi").Value = 1
 
+            On Error GoTo Gest_Err
             rrcd4.Update()
         End If
 
@@ -452,6 +456,7 @@ Partial Module I_PD_FondiContab
             rrcd4.Fields("TassoCambio").Value = 1 / TassoLocoStringa
             rrcd4.Fields("Dividi").Value = 1
 
+            On Error GoTo Gest_Err
             rrcd4.Update()
 
 
@@ -546,6 +551,7 @@ Partial Module I_PD_FondiContab
             rrcd4.Fields("TassoCambio").Value = 1 / TassoLocoStringa
             rrcd4.Fields("Dividi").Value = 1
 
+            On Error GoTo Gest_Err
             rrcd4.Update()
         End If
 
@@ -563,6 +569,11 @@ Partial Module I_PD_FondiContab
 Gest_Eri:
         Exit Sub
 Gest_Err:
+        MsgBox(Err.Description)
+        If rrcd4.State = ADODB.ObjectStateEnum.adStateOpen Then
+            If rrcd4.EditMode = ADODB.EditModeEnum.adEditAdd Then rrcd4.CancelUpdate()
+            rrcd4.Close()
+        End If
         ' Resume clears the pending error before leaving by Gest_Eri.
         Resume Gest_Eri
 
