@@ -16,8 +16,9 @@ Partial Module I_PD_FondiContab
 
 
         I_PD_Fondi.TRNumReg.Text = Progressivo_Primanota
+        cn.BeginTrans()
         ' Until the On Error Resume Next below, an error jumps to Errore_Riga_Primanota, which
-        ' resumes at the statement after the failing one.
+        ' reports it and cancels the whole entry.
         On Error GoTo Errore_Riga_Primanota
         ' This recordset is used only for AddNew and Update, and no existing row is read from it.
         TblOutput = "select * from partitadoppia where idtransazione =0"
@@ -101,8 +102,8 @@ Partial Module I_PD_FondiContab
         rrcd4!IdSedeCompetenza = PD_SedeCom
         rrcd4!IdSedeAmm = PD_SedeAmm
 
-        ' From here to the end of the sub, a failing statement is skipped and execution continues
-        ' with the next one. This replaces the earlier error handler.
+        ' From here until the error handler is set again before Update, a failing statement is
+        ' skipped and execution continues with the next one.
         On Error Resume Next
         If F_UsaContatto(rrcd4!iDConto) = True Then
             rrcd4!IdContatto = PD_Contatto
@@ -150,6 +151,7 @@ Partial Module I_PD_FondiContab
         rrcd4!IsoValuta = ValRend
         rrcd4!TassoCambio = 1 / ValoreRendiconto
         rrcd4!dividi = 1
+        On Error GoTo Errore_Riga_Primanota
         rrcd4.Update()
         ' The bank row withdraws the full TRAmountInCurr and TRGrossTransferred, balancing the
         ' sending-account row plus the charges row.
@@ -237,6 +239,7 @@ Partial Module I_PD_FondiContab
         rrcd4!IsoValuta = ValRend
         rrcd4!TassoCambio = 1 / ValoreRendiconto
         rrcd4!dividi = 1
+        On Error GoTo Errore_Riga_Primanota
         rrcd4.Update()
         ' Without a charge value no charges row is added, and the sending account gets the full
         ' TRAmountInCurr.
@@ -332,6 +335,7 @@ Partial Module I_PD_FondiContab
             rrcd4!IsoValuta = ValRend
             rrcd4!TassoCambio = 1 / ValoreRendiconto
             rrcd4!dividi = 1
+            On Error GoTo Errore_Riga_Primanota
             rrcd4.Update()
         End If
         ' For any IdValuta other than 1001, a pair of rows is added: a deposit on F_ContoTransfers
@@ -432,6 +436,7 @@ Partial Module I_PD_FondiContab
             rrcd4!IsoValuta = ValRend
             rrcd4!TassoCambio = 1 / ValoreRendiconto
             rrcd4!dividi = 1
+            On Error GoTo Errore_Riga_Primanota
             rrcd4.Update()
 
             rrcd4.AddNew()
@@ -524,10 +529,13 @@ Partial Module I_PD_FondiContab
             rrcd4!IsoValuta = ValRend
             rrcd4!TassoCambio = 1 / ValoreRendiconto
             rrcd4!dividi = 1
+            On Error GoTo Errore_Riga_Primanota
             rrcd4.Update()
         End If
         ' The recordset is closed before P_AggiornaLoco runs with the same number and site.
         rrcd4.Close()
+        cn.CommitTrans()
+        On Error Resume Next
         I_PD_Fondi.TRNumReg.Text = Progressivo_Primanota
 
         P_AggiornaLoco(Progressivo_Primanota, Id_SedeGlobale)
@@ -536,9 +544,14 @@ Fine_Riga_Primanota:
         Exit Sub
         Resume Fine_Riga_Primanota
 Errore_Riga_Primanota:
-        ' Execution continues with the statement after the one that failed, so the failed
-        ' assignment's value is not set on the row.
-        Resume Next
+        ' The error is shown and every row of this entry is discarded, so no partial entry is saved.
+        MsgBox(Err.Description)
+        If rrcd4.State = ADODB.ObjectStateEnum.adStateOpen Then
+            If rrcd4.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
+            rrcd4.Close()
+        End If
+        cn.RollbackTrans()
+        Resume Fine_Riga_Primanota
     End Sub
 
 End Module
