@@ -53,7 +53,7 @@ Partial Module I_PD_FondiContab
         TblOutput = "select * from partitadoppia where idtransazione =0"
         rrcd4.Open(TblOutput, cn, ADODB.CursorTypeEnum.adOpenKeyset,
                        ADODB.LockTypeEnum.adLockPessimistic)
-        On Error Resume Next
+        On Error GoTo L1
         rrcd4.AddNew()
 
         rrcd4.Fields("idprogetto").Value = 10000001
@@ -347,6 +347,8 @@ L2:     rrcd4.Close()
 L0:
         ' Rounding can still leave the transaction unbalanced in euro; this pass finds the
         ' remaining difference and puts it on one line.
+        On Error Resume Next
+        rrcd4.CancelUpdate()
         Close_rrcd()
         TblOutput = "SELECT "
         TblOutput += " sum(eurodepositi-europrelievi) as differenza,"
