@@ -161,9 +161,9 @@ Errore:
 
 
     Public Sub FPAggiorna_Lgg()
-        ' Any failing step, such as a bad date or a failed Update, is skipped without notice and
-        ' the routine carries on to the next statement.
-        On Error Resume Next
+        ' Any failing step, such as a bad date or a failed Update, stops the routine and is
+        ' reported by the handler at the end.
+        On Error GoTo Errore
 
         Dim Num As Double
         AggiornaProgressivoPrimaNota(Num)
@@ -315,7 +315,7 @@ Errore:
         rrcd4.Fields("Description").Value = PD_Descrizione
         rrcd4.Fields("Ref_Nr").Value = ""
 
-        rrcd4.Fields("icontatto").Value = 0
+        rrcd4.Fields("idContatto").Value = 0
         rrcd4.Fields("idconto").Value = PD_ContoD
 
         ' The credit side follows the same rule as the debit side: a registry account is replaced
@@ -408,6 +408,13 @@ Errore:
         P_AggiornaLoco(Num, Id_SedeGlobale)
 
         MsgBox(S_InfoRcdNr() & Num, MsgBoxStyle.Information)
+        Exit Sub
+Errore:
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
+        If rrcd4.State <> ObjectStateEnum.adStateClosed Then
+            If rrcd4.EditMode = EditModeEnum.adEditAdd Then rrcd4.CancelUpdate()
+            rrcd4.Close()
+        End If
 
 
     End Sub
