@@ -5,7 +5,7 @@ Partial Module I_PD_FondiContab
     ''' transaction number. The lines are a withdrawal from the bank account, a deposit to the
     ''' transfers-from-loco account, an optional bank charge, and a mirrored send/transfer pair. A
     ''' link row in partitadoppiaCollegate comes last. It returns silently, posting nothing, when
-    ''' the rate text is not numeric or the net transferred box is empty.
+    ''' the rate, gross or received text is not numeric or the net transferred box is empty.
     ''' </summary>
     Public Sub THqHqLgg_THqToHqInvertito()
         'Conversione Valuta
@@ -18,6 +18,7 @@ Partial Module I_PD_FondiContab
         ' Otherwise it keeps whatever value it already held.
         If IsNt(PD_ProgR) = False And PD_ProgR > 10000001 Then mPDPS = Sede_progetto(PD_ProgR) : PD_SedeCom = mPDPS
         If IsNt(I_PD_Fondi.THqHqNetTransferred.Text) Then Exit Sub
+        If IsNumeric(I_PD_Fondi.THqHqGrossbirr.Text) = False Or IsNumeric(I_PD_Fondi.THqHqreceived.Text) = False Then Exit Sub
 
         ' Rate is gross over net, to 6 decimals. For example, THqHqGrossbirr 550000 and net 10000
         ' give 55.
@@ -202,6 +203,10 @@ Partial Module I_PD_FondiContab
             rrcd4.Fields("importoprelievi").Value = 0
             rrcd4.Fields("eurodepositi").Value = THqHqC_bank
             rrcd4.Fields("europrelievi").Value = 0
+            If rrcd4.Fields("importodepositi").Value < 0 Then rrcd4.Fields("importoprelievi").Value = rrcd4.Fields("importodepositi").Value * -1 : rrcd4.Fields("importodepositi").Value = 0
+            If rrcd4.Fields("importoprelievi").Value < 0 Then rrcd4.Fields("importodepositi").Value = rrcd4.Fields("importoprelievi").Value * -1 : rrcd4.Fields("importoprelievi").Value = 0
+            If rrcd4.Fields("eurodepositi").Value < 0 Then rrcd4.Fields("europrelievi").Value = rrcd4.Fields("eurodepositi").Value * -1 : rrcd4.Fields("eurodepositi").Value = 0
+            If rrcd4.Fields("europrelievi").Value < 0 Then rrcd4.Fields("eurodepositi").Value = rrcd4.Fields("europrelievi").Value * -1 : rrcd4.Fields("europrelievi").Value = 0
             rrcd4.Fields("idsede").Value = Id_SedeGlobale
             rrcd4.Fields("numerotransazione").Value = nrTr
             rrcd4.Fields("idprogettorendiconto").Value = PD_ProgR
