@@ -108,8 +108,8 @@ Friend Class I_Prelievo
 
         rrcd4.Fields("idsedeamm").Value = C_SedeAmm
 
-        ' From here on a failing statement is skipped and the next one runs. This stays in effect
-        ' for the second row, the Close and the final message.
+        ' From here a failing statement is skipped and the next one runs, up to the first Update;
+        ' a failing Update stops the write.
         On Error Resume Next
         rrcd4.Fields("DValuta").Value = 0
         rrcd4.Fields("AValuta").Value = 0
@@ -120,7 +120,9 @@ Friend Class I_Prelievo
         ' DValuta and AValuta always end as 0, since each amount is multiplied by 0.
         rrcd4.Fields("DValuta").Value = rrcd4.Fields("importodepositi").Value * 0
         rrcd4.Fields("AValuta").Value = rrcd4.Fields("importoprelievi").Value * 0
+        On Error GoTo Errore
         rrcd4.Update()
+        On Error Resume Next
 
         rrcd4.AddNew()
 
@@ -187,7 +189,8 @@ Friend Class I_Prelievo
 Uscita:
         Close_rrcd()
         Exit Sub
-
+Errore:
+        rrcd4.CancelUpdate()
         MsgBox(Err.Description)
         Resume Uscita
 
@@ -278,7 +281,11 @@ Uscita:
         ' 13 is Enter and 9 is Tab; both move focus to the next field.
         If KeyAscii = 13 Or KeyAscii = 9 Then
             If C_ProgettoRendiconto > 10000001 Then
-                ComboSedeAmm.Focus()
+                If UsaSedeAmm() Then
+                    ComboSedeAmm.Focus()
+                Else
+                    DCBItem_0.Focus()
+                End If
                 Exit Sub
             End If
             If IsNt(C_SedeC) Then
@@ -322,10 +329,11 @@ Uscita:
 
             sql = sql & vbCrLf & "   and (chiuso=0 or chiuso is null ) order by titolobreve"
 
+            Dim sFiltro As String = DcProgetto.Text
             CaricaCB(DcProgetto, sql, "TitoloBreve", "id")
 
             On Error Resume Next
-            DcProgetto.Text = CaricaValore("progetti", ("titolobreve"), ("id"), C_Progetto)
+            DcProgetto.Text = sFiltro
             With DcProgetto
                 .Select(0, Len(.Text))
             End With
