@@ -26,6 +26,13 @@ Partial Friend Class I_partita_doppiaAmantiXls
 		PosDgv1 = 0
 		PosDgv1 = DataGrid2.CurrentRow.Index
 		pos = DataGrid2.CurrentRow.Index
+		' The row must exist and hold its account and amount cells before any test below runs.
+		' RigaValida stays False if reading the row fails.
+		Dim RigaValida As Boolean = False
+		RigaValida = Not String.IsNullOrEmpty(Convert.ToString(DataGrid2.Rows(C_rig).Cells("idconto").Value)) AndAlso Not String.IsNullOrEmpty(Convert.ToString(DataGrid2.Rows(C_rig).Cells("idcontocp").Value)) AndAlso IsNumeric(DataGrid2.Rows(C_rig).Cells("importoprelievi").Value) AndAlso IsNumeric(DataGrid2.Rows(C_rig).Cells("importodepositi").Value) AndAlso IsNumeric(DataGrid2.Rows(C_rig).Cells("europrelievi").Value) AndAlso IsNumeric(DataGrid2.Rows(C_rig).Cells("eurodepositi").Value)
+		If Not RigaValida Then
+			Exit Sub
+		End If
 		' Every cell from here on is read from row C_rig, not from the current row index recorded
 		' above.
 		If DataGrid2.Rows(C_rig).Cells("idconto").Value = F_ContoTransfers Then
@@ -53,8 +60,8 @@ Partial Friend Class I_partita_doppiaAmantiXls
 				LoadForm("TransfersHQCambiaValutaIE", True)
 				TransfersHQCambiaValutaIE.Iddate.Text = DataGrid2.Rows(C_rig).Cells("dataTransazione").Value
 				' The currency-change form gets deposits minus withdrawals in the row's own
-				' currency. Both transfer branches compute it this way. For example, deposits 3000
-				' and withdrawals 0 give 3000.
+				' currency. The counterpart branch takes withdrawals minus deposits. For example,
+				' deposits 3000 and withdrawals 0 give 3000.
 				TransfersHQCambiaValutaIE.AmountInCurrency.Text = DataGrid2.Rows(C_rig).Cells("importodepositi").Value - DataGrid2.Rows(C_rig).Cells("importoprelievi").Value
 			End If
 			' Every branch that opens a form resets these two counters to 0 before hiding this
@@ -83,7 +90,7 @@ Partial Friend Class I_partita_doppiaAmantiXls
 				Else
 					LoadForm("TransfersHQCambiaValutaIE", True)
 					TransfersHQCambiaValutaIE.Iddate.Text = DataGrid2.Rows(C_rig).Cells("dataTransazione").Value
-					TransfersHQCambiaValutaIE.AmountInCurrency.Text = DataGrid2.Rows(C_rig).Cells("importodepositi").Value - DataGrid2.Rows(C_rig).Cells("importoprelievi").Value
+					TransfersHQCambiaValutaIE.AmountInCurrency.Text = DataGrid2.Rows(C_rig).Cells("importoprelievi").Value - DataGrid2.Rows(C_rig).Cells("importodepositi").Value
 				End If
 				N_transizione = 0
 				Sede_Passaggio = 0
