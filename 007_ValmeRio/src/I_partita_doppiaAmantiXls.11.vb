@@ -22,10 +22,10 @@ Partial Friend Class I_partita_doppiaAmantiXls
 				Exit Sub
 			End If
 
-			' From here on, errors are skipped and execution continues, so the row delete and
-			' Ridimensiona still run if CancellaPn fails, and Ridimensiona still runs if the
-			' delete fails.
-			On Error Resume Next
+			' From here on, an error stops the remaining steps and is reported, so Ridimensiona
+			' runs only if the delete succeeds. CancellaPn handles its own errors and refusals, so
+			' the row delete still runs after it.
+			Try
 			CancellaPn(N_transizione, Sede_Passaggio)
 			
 			' Removes the transaction row by its id (N_riga) from the table named in NomeTabella,
@@ -33,10 +33,11 @@ Partial Friend Class I_partita_doppiaAmantiXls
 			sql = " delete from  " & NomeTabella
 			sql = sql & vbCrLf & " where "
 			sql = sql & vbCrLf & " idTransazione = " & N_riga
-			EseguiSqlComm(sql)
-			On Error Resume Next
-			On Error Resume Next
+			cn.Execute(sql)
 			Ridimensiona()
+			Catch ex As Exception
+				MsgBox(ex.Message, MsgBoxStyle.Critical)
+			End Try
 		End If
 		' This reset runs whether or not the user confirmed, so declining either prompt also
 		' clears the selection and the user must pick the row again.
