@@ -29,11 +29,13 @@ Partial Friend Class I_partita_doppiaAmantiXls
                     sql = sql & vbCrLf & " tipoanagrafica.IdTipoAnagrafica  "
                     sql = sql & vbCrLf & " where idcontatto = "
                     sql = sql & C_fornitore
-                    ' Fields are read without an EOF check, so C_fornitore must match a contatti
-                    ' row joined to a tipoanagrafica.
+                    ' Fields are read only when C_fornitore matches a contatti row joined to a
+                    ' tipoanagrafica.
                     rrcd21.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-                    C_Conto = rrcd21.Fields("idconto").value
-                    C_IdGruppo = rrcd21.Fields("idconto1").value
+                    If Not rrcd21.EOF Then
+                        C_Conto = rrcd21.Fields("idconto").value
+                        C_IdGruppo = rrcd21.Fields("idconto1").value
+                    End If
                     Close_rrcd()
                 End If
                 Description.Focus()
@@ -51,11 +53,13 @@ Partial Friend Class I_partita_doppiaAmantiXls
                     sql = sql & vbCrLf & " where idcontatto = "
                     sql = sql & C_fornitore
                     rrcd21.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-                    C_Conto = rrcd21.Fields("idconto").value
-                    C_IdGruppo = rrcd21.Fields("idconto1").value
-                    DCBItem.Text = CaricaValore("conti",
-                                                "nomeconto + ' ' + contoreport",
-                                                "idconto", C_Conto)
+                    If Not rrcd21.EOF Then
+                        C_Conto = rrcd21.Fields("idconto").value
+                        C_IdGruppo = rrcd21.Fields("idconto1").value
+                        DCBItem.Text = CaricaValore("conti",
+                                                    "nomeconto + ' ' + contoreport",
+                                                    "idconto", C_Conto)
+                    End If
                     Close_rrcd()
                     Description.Enabled = True
                     Description.Focus()
