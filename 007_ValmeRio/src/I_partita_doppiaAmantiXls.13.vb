@@ -28,6 +28,7 @@ Partial Friend Class I_partita_doppiaAmantiXls
                     DataFattura.SelectionStart = 0
                     DataFattura.SelectionLength = Len(DataFattura.Text)
                     DataFattura.Focus()
+                    Exit Sub
                 Else
                     DataFattura.Text = Val_Data
                 End If
@@ -191,7 +192,12 @@ Partial Friend Class I_partita_doppiaAmantiXls
 
         Exit Sub
 Errore_Form_record:
-        Resume Next
+        MsgBox(Err.Description)
+        Resume Esci_SalvaRiga
+Esci_SalvaRiga:
+        On Error Resume Next
+        rrcd1.CancelUpdate()
+        rrcd1.Close()
     End Sub
     ''' <summary>
     ''' Converts the typed foreign amount to euro using the rate valid on the report date. Returns 0
