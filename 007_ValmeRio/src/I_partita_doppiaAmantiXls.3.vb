@@ -145,7 +145,7 @@ Partial Class I_partita_doppiaAmantiXls
             sql = sql & vbCrLf & " and (not eurodepositi is null)"
             sql = sql & vbCrLf & " and (not europrelievi is null)"
             ' The WHERE clause is always present by now, so the date condition is joined with AND.
-            If IsNothing.IsNt(EndDate) = False Then
+            If IsNothing.IsNt(EndDate) = False And IsDate(StartDate.Text) Then
                 If InStr(1, sql, "where") = 0 Then
                     sql = sql & vbCrLf & " where "
                 Else
@@ -186,7 +186,7 @@ Partial Class I_partita_doppiaAmantiXls
             sql = sql & vbCrLf & " conti.idgruppi like " & "'C.IV.1.1'"
             sql = sql & vbCrLf & " and (not eurodepositi is null)"
             sql = sql & vbCrLf & " and (not europrelievi is null)"
-            If IsNothing.IsNt(EndDate) = False Then
+            If IsNothing.IsNt(EndDate) = False And IsDate(StartDate.Text) Then
                 If InStr(1, sql, "where") = 0 Then
                     sql = sql & vbCrLf & " where "
                 Else
@@ -224,7 +224,7 @@ Partial Class I_partita_doppiaAmantiXls
             sql = sql & vbCrLf & " (conti.idgruppi like " & "'C.IV.2.1' or conti.idgruppi like " & "'C.IV.3.1')"
             sql = sql & vbCrLf & " and (not eurodepositi is null)"
             sql = sql & vbCrLf & " and (not europrelievi is null)"
-            If IsNothing.IsNt(EndDate) = False Then
+            If IsNothing.IsNt(EndDate) = False And IsDate(StartDate.Text) Then
                 If InStr(1, sql, "where") = 0 Then
                     sql = sql & vbCrLf & " where "
                 Else
@@ -262,7 +262,7 @@ Partial Class I_partita_doppiaAmantiXls
             sql = sql & vbCrLf & " (conti.idgruppi like " & "'C.IV.2.2' or conti.idgruppi like " & "'C.IV.3.2')"
             sql = sql & vbCrLf & " and (not eurodepositi is null)"
             sql = sql & vbCrLf & " and (not europrelievi is null)"
-            If IsNothing.IsNt(EndDate) = False Then
+            If IsNothing.IsNt(EndDate) = False And IsDate(StartDate.Text) Then
                 If InStr(1, sql, "where") = 0 Then
                     sql = sql & vbCrLf & " where "
                 Else
