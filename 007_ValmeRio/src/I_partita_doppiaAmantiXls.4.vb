@@ -46,7 +46,7 @@ Partial Friend Class I_partita_doppiaAmantiXls
             MsgBox(ModuleTraduzioni.S_SelProj())
             Exit Sub
         End If
-        If IsNt(Description) Then
+        If IsNt(Description.Text) Then
             Errore = True
             MsgBox(ModuleTraduzioni.S_NonCompleto())
             Exit Sub
@@ -161,7 +161,7 @@ Partial Friend Class I_partita_doppiaAmantiXls
                 .MoveFirst()
             End If
             '    
-            On Error Resume Next
+            On Error GoTo ErrSalvataggio
             .Fields("idsedeamm").Value = C_SedeAmm
             If Not IsNt(Data.Text) Then .Fields("dataTransazione").Value = Data.Text
             If Not IsNt(Data.Text) Then .Fields("datareport").Value = Data.Text
@@ -304,7 +304,7 @@ Partial Friend Class I_partita_doppiaAmantiXls
                 End If
             End If
 
-            On Error Resume Next
+            On Error GoTo ErrSalvataggio
             rrcd4.Fields("DValuta").Value = 0
             rrcd4.Fields("AValuta").Value = 0
 
@@ -330,6 +330,15 @@ Partial Friend Class I_partita_doppiaAmantiXls
         Nr_Record.Text = iii
 
         SalvaRiga()
+        Exit Sub
+ErrSalvataggio:
+        Errore = True
+        MsgBox(Err.Description)
+        Resume ChiudiSalvataggio
+ChiudiSalvataggio:
+        On Error Resume Next
+        rrcd4.CancelUpdate()
+        Close_rrcd()
     End Sub
 
     ''' <summary>
