@@ -23,6 +23,28 @@ Partial Friend Class I_partita_doppiaAmantiXls
 
         On Error Resume Next
 
+        N_transizione = Nothing
+        Sede_Passaggio = Nothing
+        C_Conto = Nothing
+        C_fornitore = Nothing
+        C_Progetto = Nothing
+        C_contoCp = Nothing
+        C_fornitoreCp = Nothing
+        C_Sede = Nothing
+        C_SedeAmm = Nothing
+        Id_Badge = Nothing
+        N_Badge = Nothing
+        Id_BadgeCp = Nothing
+        N_BadgeCp = Nothing
+        Nr_Record.Text = ""
+        Data.Text = ""
+        DataFattura.Text = ""
+        Data_report.Text = ""
+        Account.Text = ""
+        Description.Text = ""
+        Ref_nr.Text = ""
+        If DataGrid2.CurrentRow Is Nothing Then Exit Sub
+
 
         PosStart1 = DataGrid2.FirstDisplayedScrollingRowIndex
         PosDgv1 = 0
