@@ -15,8 +15,8 @@ Partial Friend Class I_partita_doppiaAmantiXls
 
 
 Private Sub DataGrid2_DoubleClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DataGrid2.DoubleClick
-' Any failing statement moves on to the next one, so a missing current row or cell does not stop
-' the handler.
+' Any failing statement moves on to the next one; a missing current row or unreadable key cell is
+' caught through Err before the transaction keys are used.
 On Error Resume Next
 
 	If IsNothing.IsNt(DataGrid2.Rows.Count) = True Then Exit Sub
@@ -37,6 +37,7 @@ On Error Resume Next
 	' still True, the form just hides; otherwise the transaction is checked and reloaded here.
 	Correzione_Guidata = True
 
+	Err.Clear()
 	' The scroll position and current row are kept in PosStart1 and PosDgv1 for other members of
 	' the form.
 	PosStart1 = DataGrid2.FirstDisplayedScrollingRowIndex
@@ -55,6 +56,11 @@ On Error Resume Next
 	' filters on both.
 	Sede_Passaggio = DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("idsede").Value
 	N_transizione = DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("numerotransazione").Value
+	If Err.Number <> 0 Then
+		Sede_Passaggio = 0
+		N_transizione = 0
+		Exit Sub
+	End If
 
 	Option1_2.Checked = True
 
@@ -313,7 +319,7 @@ Private Sub Account_Enter(ByVal eventSender As Object, ByVal eventArgs As EventA
 	End If
 
 
-	If IsNothing.IsNt(Account) = True Then Account.Text = "0"
+	If IsNothing.IsNt(Account.Text) = True Then Account.Text = "0"
 
 	With Account
 		.Select(0, Len(.Text))
