@@ -318,8 +318,8 @@ Partial Friend Class I_partita_doppia_ConValuta
 
         ' Contacts are listed as name plus badge, so two contacts with the same name can be told
         ' apart.
-        sql = "SELECT  IdContatto, NomeSocietà + ' ' + Badge as nomesocietà From contatti"
-        sql = sql & vbCrLf & " ORDER BY NomeSocietà + ' ' + Badge"
+        sql = "SELECT  IdContatto, NomeSocietà + ' ' + ISNULL(Badge, '') as nomesocietà From contatti"
+        sql = sql & vbCrLf & " ORDER BY NomeSocietà + ' ' + ISNULL(Badge, '')"
         CaricaCB2(DataCombo2, sql, "nomesocietà", "idcontatto")
 
         On Error Resume Next
