@@ -107,7 +107,7 @@ Partial Friend Class I_partita_doppia_ConValuta
         End If
 
 
-        If IsNothing.IsNt(Description.Text) = False Then C_descrizione = Trim(Microsoft.VisualBasic.Left(Description.Text, 60))
+        If IsNothing.IsNt(Description.Text) = False Then C_descrizione = Trim(Microsoft.VisualBasic.Left(Description.Text, 60)) Else C_descrizione = ""
 
         If IsNothing.IsNt(C_descrizione) = True Then
             MsgBox(S_WrongDescription)
@@ -268,7 +268,13 @@ Partial Friend Class I_partita_doppia_ConValuta
         Exit Sub
 
 gesterrore:
-        Resume Next
+        MsgBox(Err.Description)
+        Errore = True
+        Resume annulla
+annulla:
+        On Error Resume Next
+        rrcd1.CancelUpdate()
+        rrcd1.Close()
 
     End Sub
     ''' <summary>
