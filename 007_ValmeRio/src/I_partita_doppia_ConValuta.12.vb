@@ -69,6 +69,8 @@ Partial Friend Class I_partita_doppia_ConValuta
 
                 DataCombo2.Text = _
                         CaricaValore("contatti", "NomeSocietà + ' ' + Badge", "idcontatto", C_Contatto)
+            Else
+                rrcd21.Close()
             End If
         Else
 
