@@ -42,7 +42,7 @@ Partial Friend Class I_partita_doppia_ConValuta
             Exit Sub
         End If
 
-        If Campo Like "idContatto " Then
+        If Campo Like "idContatto" Then
             DataGrid2.Rows(PosDgv1).Cells(Campo).Value = SalvaValore
             SalvaValore = ""
             Exit Sub
@@ -95,7 +95,7 @@ Partial Friend Class I_partita_doppia_ConValuta
                                     Else
                                         If Campo Like "DataFattura" Then
                                         Else
-                                            If Campo Like "NrRes " Then
+                                            If Campo Like "NrRes" Then
                                             Else
                                                 If Campo Like "Definito" Then
                                                     PosDgv1 = 0
@@ -137,7 +137,7 @@ Partial Friend Class I_partita_doppia_ConValuta
         If Campo = "Quantita" Then
             Dim stringa1 As String
 
-            stringa1 = DataGrid2.Rows(PosDgv1).Cells(Campo).Value
+            If Not IsDBNull(DataGrid2.Rows(PosDgv1).Cells(Campo).Value) Then stringa1 = DataGrid2.Rows(PosDgv1).Cells(Campo).Value
 
             If IsNt(stringa1) Then
                 sql = " Update Templgg" & NomePc & " SET " & Campo & " = NULL"
@@ -232,15 +232,15 @@ Partial Friend Class I_partita_doppia_ConValuta
         Mvalore = DataGrid2.Rows(PosDgv1).Cells(Campo).Value
 
 
-        ' A numeric entry is rebuilt through Double, so "007" becomes "7". This also applies to
-        ' Description, Ref_Nr and NrPr text.
-        If IsNumeric(Mvalore) Then
+        ' A numeric entry is rebuilt through Double, so "007" becomes "7". Description, Ref_Nr
+        ' and NrPr text is kept as typed.
+        If IsNumeric(Mvalore) And Not (Campo Like "Description" Or Campo Like "Ref_Nr" Or Campo = "NrPr") Then
             Dim NValoreN As Double
             NValoreN = CDbl(Mvalore)
             Mvalore = CStr(NValoreN)
         End If
 
-        If Campo Like "Datareport" Or Campo Like "DataFattura" Then
+        If Campo Like "DataReport" Or Campo Like "DataFattura" Then
 
             If IsDBNull(DataGrid2.Rows(PosDgv1).Cells(Campo).Value) Then
                 DataGrid2.Rows(PosDgv1).Cells(Campo).Value = SalvaValore
@@ -314,7 +314,7 @@ Partial Friend Class I_partita_doppia_ConValuta
                 Exit Sub
             End If
             ' The report date is written to every row of the table, not just to the edited row.
-            If Campo Like "Datareport" Then
+            If Campo Like "DataReport" Then
                 Val_Data = CStr(nd)
                 Data_report.Text = CStr(Mvalore)
                 sql = "Update TempLgg" & NomePc & " Set "
@@ -325,9 +325,9 @@ Partial Friend Class I_partita_doppia_ConValuta
             End If
 
         End If
-        ' From here on, errors in the saves below are ignored, and the balance is still
+        ' From here on, an error in the saves below is reported, and the balance is not
         ' recalculated.
-        On Error Resume Next
+        On Error GoTo ErroreSalvataggio
         If Campo Like "Description" Then
             Dim stringa As String
 
@@ -363,7 +363,7 @@ Partial Friend Class I_partita_doppia_ConValuta
 
         End If
 
-        If Campo Like "NumeroFatturaAcquisto" Then
+        If Campo Like "numerofatturaacquisto" Then
             Dim stringa As String
 
             stringa = Trim(Strings.Left(CStr(Mvalore), 15))
@@ -425,9 +425,20 @@ Partial Friend Class I_partita_doppia_ConValuta
         End If
         ' This runs only after a saved edit. Every earlier exit skips the resize and the balance
         ' recalculation.
+        On Error Resume Next
         Ridimensiona()
 
         Calcola_balance()
+        SalvaValore = ""
+        Exit Sub
+
+ErroreSalvataggio:
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
+        Resume ChiudiSalvataggio
+ChiudiSalvataggio:
+        On Error Resume Next
+        rrcd1.CancelUpdate()
+        rrcd1.Close()
         SalvaValore = ""
     End Sub
 
