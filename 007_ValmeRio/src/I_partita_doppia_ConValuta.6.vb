@@ -324,7 +324,7 @@ ERR_NGP_Cmd:
         ' focus to the date.
         If IsNt(C_ProgettoRendiconto) = False And C_ProgettoRendiconto > 10000001 Then
 
-            Me.Cursor = System.Windows.Forms.Cursors.Default
+            Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
             C_SedeCompetenza = Sede_progetto(C_ProgettoRendiconto)
             If IsNt(C_SedeCompetenza) = False Then
                 ' The administrative office defaults to Id_SedeGlobale only when none is set yet,
@@ -357,7 +357,7 @@ ERR_NGP_Cmd:
             ' Works on the project stored by the last committed selection; text typed into the box
             ' alone does not change it.
             If IsNt(C_ProgettoRendiconto) = False And C_ProgettoRendiconto > 10000001 Then
-                Me.Cursor = System.Windows.Forms.Cursors.Default
+                Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
                 C_SedeCompetenza = Sede_progetto(C_ProgettoRendiconto)
                 If IsNt(C_SedeCompetenza) = False Then
                     If IsNt(C_SedeAmm) = True Then
