@@ -70,6 +70,7 @@ Partial Friend Class I_partita_doppia_ConValuta
         End If
     End Sub
     Private Sub Command1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command1.Click
+        Dim Salvato As Boolean
         If IsNt(C_SedeCompetenza) Then
             MsgBox(S_MancaSede)
             Errore = True
@@ -161,6 +162,7 @@ Partial Friend Class I_partita_doppia_ConValuta
                     SalvaPD()
                     Me.Cursor = System.Windows.Forms.Cursors.Default
                     If Errore Then Exit Sub
+                    Salvato = True
                     Description.Text = "Seleziona"
                     DcProgetto.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
                     DcProgetto.BackColor = System.Drawing.ColorTranslator.FromOle(&H99FFFF)
@@ -207,7 +209,12 @@ Pulizia:
         cn.Execute(sql)
         Exit Sub
 32432:
-        Resume Next
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
+        Me.Cursor = System.Windows.Forms.Cursors.Default
+        ' Once SalvaPD has stored the entry, the reset and the clearing of the temp rows still run,
+        ' so the same lines cannot be saved twice.
+        If Salvato Then Resume Next
+        Exit Sub
         Resume Pulizia
 
     End Sub
