@@ -58,12 +58,12 @@ Partial Friend Class I_partita_doppia_ConValuta
             Else
                 Eurodepositi.Text = FormatNumber(0, 2, TriState.False)
             End If
-            ' If the comparison below raises, Resume Next continues with the first statement of
-            ' the Then block, so the save still runs.
+            ' Non-numeric text in the currency deposit counts as no amount, so the comparison
+            ' below does not raise.
             On Error Resume Next
             ' Only a positive amount on either deposit field saves. Otherwise focus passes to the
             ' euro withdrawal.
-            If Eurodepositi.Text > 0 Or ImportoDepositi.Text > 0 Then
+            If Eurodepositi.Text > 0 Or (IsNumeric(ImportoDepositi.Text) AndAlso ImportoDepositi.Text > 0) Then
                 Europrelievi.Text = 0
                 ImportoPrelievi.Text = 0
                 ' Errore must be cleared before Salvataggio so that a True afterwards belongs to
