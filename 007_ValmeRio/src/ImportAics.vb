@@ -129,9 +129,8 @@ L0:
     Private Sub Command2_Click(sender As Object, e As EventArgs) Handles Command2.Click
         If IsNt(C_Progetto) Then Exit Sub
 
-        ' Errors are not reported here; after a failing statement the loop goes on with the next
-        ' one.
-        On Error Resume Next
+        ' An error is reported and stops the loop; lines already written stay written.
+        On Error GoTo L0
 
         ' Only lines linked to an account are written; an IdConto that is NULL or 0 means the
         ' BItem had no account in this project.
@@ -179,6 +178,16 @@ L0:
             rrcd1.Close()
             rrcd0.MoveNext()
         End While
+        rrcd0.Close()
+        Ridimensiona()
+        Exit Sub
+L0:
+        MsgBox(Err.Description)
+        Resume L1
+L1:
+        On Error Resume Next
+        rrcd1.CancelUpdate()
+        rrcd1.Close()
         rrcd0.Close()
         Ridimensiona()
 
@@ -302,6 +311,7 @@ L0:
         Dim nn As Integer
         If IsNt(C_Progetto) Then Exit Sub
         If IsNt(NrRes.Text) Then Exit Sub
+        If Not IsNumeric(NrRes.Text) Then Exit Sub
         nn = NrRes.Text
         If IsNt(nn) Then Exit Sub
         ' The number entered is stored in the project's idConto1 field.
