@@ -306,7 +306,13 @@ Errore:
 
 
         If ApriFileExcel(OpenFileDialog1, Namefile1) = True Then
+            Err.Clear()
             ImportaAics(Namefile1)
+            ' ImportaAics raises its error here; the message is shown and the form is not opened.
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description)
+                Exit Sub
+            End If
         Else
             ' If no file is chosen, the empty table is left in place and the import form is not
             ' opened.

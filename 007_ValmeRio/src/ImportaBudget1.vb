@@ -189,7 +189,11 @@ Errore_:
         Exit Sub
 
 Errore_:
-        Resume Next
+        Dim NumErr As Integer = Err.Number
+        Dim SrcErr As String = Err.Source
+        Dim DescErr As String = Err.Description
+        CloseExcel()
+        Err.Raise(NumErr, SrcErr, DescErr)
 
     End Sub
 End Module
