@@ -1065,8 +1065,9 @@ ErrExec:
             sql = sql & vbCrLf & " id = " & Id_Progetto
             rrcd1.Open(sql, cn, 1, 2)
             Dim Tasso As Decimal
-            ' With no progettitermine row the box keeps whatever text it already had.
+            ' With no progettitermine row the box is reset to 1,0000 so the monthly rate is looked up.
             If rrcd1.EOF = True Then
+                RateOfExchange.Text = "1,0000"
             Else
                 Tasso = rrcd1.Fields("TassoBudget").Value
                 RateOfExchange.Text = FormatNumber(Tasso, 4)
@@ -1155,6 +1156,10 @@ ErrExec:
 
         End If
 esci:
+        If rrcd1.State = ObjectStateEnum.adStateOpen Then
+            If rrcd1.EditMode <> EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
         eventArgs.KeyChar = Chr(KeyAscii)
         If KeyAscii = 0 Then
             eventArgs.Handled = True
@@ -1235,8 +1240,8 @@ esci:
             QuintaParte = ""
 
             Stringa = rs.Fields("Bitem").Value
-            Stringa2 = Len(Stringa)
             If Stringa Like "*." Then Stringa = VB.Left(Stringa, Len(Stringa) - 1)
+            Stringa2 = Len(Stringa)
             ' Funzione to Funzione4 hold the positions of the first to fifth dot, 0 when there is
             ' no further dot. For '2.1.3' they are 2, 4, 0, 0, 0.
             Funzione = InStr(1, Stringa, ".")
@@ -1262,7 +1267,7 @@ esci:
                     If Funzione2 = 0 Then
                         SecondaParte = Mid(Stringa, Funzione + 1, Funzione1 - Funzione - 1)
                     Else
-                        SecondaParte = Mid(Stringa, Funzione + 1, Funzione2 - Funzione1 - 1)
+                        SecondaParte = Mid(Stringa, Funzione + 1, Funzione1 - Funzione - 1)
                     End If
             End Select
             Select Case Funzione2
@@ -1272,7 +1277,7 @@ esci:
                     If Funzione3 = 0 Then
                         TerzaParte = Mid(Stringa, Funzione1 + 1, Funzione2 - Funzione1 - 1)
                     Else
-                        TerzaParte = Mid(Stringa, Funzione2 + 1, Funzione3 - Funzione2 - 1)
+                        TerzaParte = Mid(Stringa, Funzione1 + 1, Funzione2 - Funzione1 - 1)
                     End If
             End Select
             Select Case Funzione3
@@ -1288,7 +1293,7 @@ esci:
                     Else
                         QuartaParte = Mid(Stringa, Funzione3 + 1, Funzione4 - Funzione3 - 1)
                         If Funzione3 > 0 Then
-                            QuintaParte = VB.Right(Stringa, Stringa2 - Funzione3)
+                            QuintaParte = VB.Right(Stringa, Stringa2 - Funzione4)
                         End If
                     End If
             End Select
