@@ -12,6 +12,7 @@ Friend Class ImportaDaFileXlsPd
 	Dim C_Conto As Integer
 	Dim C_contoCp As Integer
 	Dim C_Sede As Double
+	Dim C_SedePrec As Double
 	Dim C_idgruppo1 As Double
 	Dim C_idgruppo2 As Double
 	Dim C_idgruppo3 As Double
@@ -105,10 +106,10 @@ Friend Class ImportaDaFileXlsPd
 		rrcd0.Close()
 
 		TblOutput = "select "
-		TblOutput += " datatransazione,idprogetto,DataReport  "
+		TblOutput += " id,datatransazione,idprogetto,DataReport  "
 		TblOutput += " from "
 		TblOutput += " ContabilitaProgettoXls "
-		TblOutput += " group by datatransazione,idprogetto,DataReport order by datatransazione"
+		TblOutput += " order by datatransazione"
 
 
 		rrcd10.Open(TblOutput, cn, 1, 2)
@@ -120,7 +121,7 @@ Friend Class ImportaDaFileXlsPd
 			Else
 
 				' A missing report date is filled from the transaction date, and the other way
-				' round. Groups with neither date are left alone.
+				' round. Rows with neither date are left alone.
 				If IsNt(rrcd10.Fields("DataReport").Value) Then
 					rrcd10.Fields("DataReport").Value = rrcd10.Fields("datatransazione").Value
 					rrcd10.Update()
@@ -392,10 +393,11 @@ prossimo:
 		rrcd0.Close()
 
 		If Not IsNt(C_Sede) Then
-			' The chosen branch fills only rows with no administrative branch, so branches given
-			' in the sheet are kept.
-			sql = "update contabilitaprogettoXls set Idsedeamm = " & C_Sede & " where idsedeamm =0 or idsedeamm is null"
+			' The chosen branch fills rows with no administrative branch or with the branch chosen
+			' before, so other branches given in the sheet are kept.
+			sql = "update contabilitaprogettoXls set Idsedeamm = " & C_Sede & " where idsedeamm =0 or idsedeamm is null or idsedeamm = " & C_SedePrec
 			EseguiSqlComm(sql)
+			C_SedePrec = C_Sede
 
 		End If
 
@@ -450,6 +452,7 @@ prossimo:
 
 		On Error Resume Next
 		Ridimensiona()
+		Me.Cursor = Cursors.Default
 
 
 	End Sub
@@ -649,6 +652,7 @@ L1:
 			txtFileZippato.Text = nomefileinput
 		Else
 			Close()
+			Exit Sub
 		End If
 
 		On Error GoTo Errore
@@ -761,26 +765,26 @@ Errore:
 		DataGrid2.Columns(3).Width = 90
 		DataGrid2.Columns(4).Width = 90
 		DataGrid2.Columns(5).Width = 150
-		DataGrid2.Columns(6).HeaderText = "Progetto Npw"
+		DataGrid2.Columns("idprogetto").HeaderText = "Progetto Npw"
 		DataGrid2.Columns(6).Width = 150
 		DataGrid2.Columns(7).Width = 150
-		DataGrid2.Columns(8).HeaderText = "Conto Npw"
+		DataGrid2.Columns("idconto").HeaderText = "Conto Npw"
 		DataGrid2.Columns(8).Width = 150
 		DataGrid2.Columns(11).Width = 250
 		DataGrid2.Columns(12).Width = 70
-		DataGrid2.Columns(13).HeaderText = "Valuta Npw"
+		DataGrid2.Columns("idValuta").HeaderText = "Valuta Npw"
 		DataGrid2.Columns(13).Width = 70
 		DataGrid2.Columns(14).Width = 150
-		DataGrid2.Columns(15).HeaderText = "Conto C/P Npw"
+		DataGrid2.Columns("IdContoCp").HeaderText = "Conto C/P Npw"
 		DataGrid2.Columns(15).Width = 150
 		DataGrid2.Columns(16).Width = 100
-		DataGrid2.Columns(16).HeaderText = "Dare Valuta"
+		DataGrid2.Columns("ImportoDepositi").HeaderText = "Dare Valuta"
 		DataGrid2.Columns(17).Width = 100
-		DataGrid2.Columns(17).HeaderText = "Avere Valuta"
+		DataGrid2.Columns("ImportoPrelievi").HeaderText = "Avere Valuta"
 		DataGrid2.Columns(18).Width = 100
-		DataGrid2.Columns(18).HeaderText = "Dare €"
+		DataGrid2.Columns("EuroDepositi").HeaderText = "Dare €"
 		DataGrid2.Columns(19).Width = 100
-		DataGrid2.Columns(19).HeaderText = "Avere €"
+		DataGrid2.Columns("EuroPrelievi").HeaderText = "Avere €"
 
 		' Hides index 18 up to the one before last; the last column stays visible. Hidden cells
 		' still hold their values, so reads by name in Spese still work.
@@ -933,6 +937,7 @@ Errore:
 		Dim PN_Recs As Integer
 		Dim A_PrimaNota As Integer
 		Dim DA_PrimaNota As Integer
+		Dim PrimoRecord As Object = Nothing
 		Anni_Precedenti = 0
 
 		If MsgBox(S_AskImport, vbYesNo + vbQuestion) = vbNo Then
@@ -1144,7 +1149,13 @@ Errore:
 			rrcd11.Fields("DValuta").Value = rrcd11.Fields("importodepositi").Value * 0
 			rrcd11.Fields("AValuta").Value = rrcd11.Fields("importoprelievi").Value * 0
 
+			Err.Clear()
 			rrcd11.Update()
+			If Err.Number <> 0 Then
+				rrcd11.CancelUpdate()
+				GoTo L12
+			End If
+			PrimoRecord = rrcd11.AbsolutePosition
 
 
 			' Contra record: same number, dates and references, booked on idcontocp with the
@@ -1249,7 +1260,14 @@ Errore:
 			If IsNt(rrcd11.Fields("Description").Value) Then
 				rrcd11.Fields("Description").Value = "A"
 			End If
+			Err.Clear()
 			rrcd11.Update()
+			If Err.Number <> 0 Then
+				rrcd11.CancelUpdate()
+				rrcd11.AbsolutePosition = PrimoRecord
+				rrcd11.Delete()
+				GoTo L12
+			End If
 
 			' The staging row is removed only after both records are updated, so a row is either
 			' fully posted or left for export.
