@@ -1512,7 +1512,7 @@ Fine:
                 If Len("Advance " & PD_CollaboratoreL & "  " & I_PD.BPLCampoDes.Text) < 61 Then
                     .Fields("Description").Value = "Advance " & PD_CollaboratoreL & " " & I_PD.BPLCampoDes.Text
                 Else
-                    .Fields("Description").Value = Mid("Pag." & PD_CollaboratoreL & " " & I_PD.BPLCampoDes.Text, 1, 60)
+                    .Fields("Description").Value = Mid("Advance " & PD_CollaboratoreL & " " & I_PD.BPLCampoDes.Text, 1, 60)
 
                 End If
 
