@@ -188,7 +188,7 @@ errori:
         sql = sql & vbCrLf & " SET IdConto = "
         sql = sql & vbCrLf & " (SELECT   T.IDConto FROM   contatti C INNER JOIN tipoanagrafica T ON C.IdTipoAnagrafica = T.IdTipoAnagrafica "
         sql = sql & vbCrLf & "                         where C.IdContatto =TempLggBusta" & NomePc & ".idcontatto)"
-        sql = sql & vbCrLf & "WHERE IdContatto >0"
+        sql = sql & vbCrLf & "WHERE IdContatto >0 AND IdConto =0"
         cn.Execute(sql)
         '****Gruppo CONTO
         sql = "UPDATE TempLggBusta" & NomePc & " "
