@@ -118,7 +118,7 @@ Partial Class TransfersHQCambiaValutaIE
         ' New rows are saved with a null ID, which is then set from the global branch and the
         ' autonumber: branch 3 with autonumber 42 gives 30000042. IDs from different global
         ' branches stay apart while the autonumber is below 10,000,000.
-        cn.Execute("Update Transfershq set ID = " & Id_SedeGlobale * 10000000 & " + IdAutonumber  where id is null")
+        cn.Execute("Update Transfershq set ID = " & Id_SedeGlobale * 10000000 & " + IdAutonumber  where id is null and IdSede1 = " & Id_SedeGlobale)
 
     End Sub
 

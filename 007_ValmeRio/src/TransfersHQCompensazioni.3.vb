@@ -112,9 +112,9 @@ Partial Friend Class TransfersHQCompensazioni
         Cn_rcd1Update(rrcd1)
         Close_rrcd()
 
-        ' Runs after the save because IdAutonumber exists only then. It sets every row with a null
-        ' ID, e.g. office 3 and autonumber 42 give 30000042.
-        cn.Execute("Update Transfershq set ID = " & Id_SedeGlobale * 10000000.0 & " + IdAutonumber  where id is null")
+        ' Runs after the save because IdAutonumber exists only then. It sets every row of this
+        ' office with a null ID, e.g. office 3 and autonumber 42 give 30000042.
+        cn.Execute("Update Transfershq set ID = " & Id_SedeGlobale * 10000000.0 & " + IdAutonumber  where id is null and IdSede1 = " & Id_SedeGlobale)
         Exit Sub
 ErroreSalvataggio:
         Dim nErrSalva As Integer = Err.Number
