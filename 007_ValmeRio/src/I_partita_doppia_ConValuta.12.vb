@@ -33,7 +33,7 @@ Partial Friend Class I_partita_doppia_ConValuta
                     N_Badge = F_Badge(C_Contatto)
 
                     DataCombo2.Text = _
-                        CaricaValore("contatti", "NomeSocietà + ' ' + Badge", "idcontatto", C_Contatto)
+                        CaricaValore("contatti", "NomeSocietà + ' ' + ISNULL(Badge, '')", "idcontatto", C_Contatto)
                     DCBItem.Text = _
                         CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_Conto)
                     On Error Resume Next
@@ -68,7 +68,7 @@ Partial Friend Class I_partita_doppia_ConValuta
                 End If
 
                 DataCombo2.Text = _
-                        CaricaValore("contatti", "NomeSocietà + ' ' + Badge", "idcontatto", C_Contatto)
+                        CaricaValore("contatti", "NomeSocietà + ' ' + ISNULL(Badge, '')", "idcontatto", C_Contatto)
             Else
                 rrcd21.Close()
             End If

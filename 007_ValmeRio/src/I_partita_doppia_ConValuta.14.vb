@@ -162,11 +162,11 @@ Partial Friend Class I_partita_doppia_ConValuta
     Private Sub DataCombo2_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DataCombo2.Enter
         If Not IsNt(C_Conto) Then
             If Not F_UsaBadge(C_Conto) Then
-                sql = "SELECT  IdContatto, NomeSocietà + ' ' + Badge as nomesocietà From contatti" & F_IdTipo(C_Conto)
-                sql = sql & vbCrLf & " ORDER BY NomeSocietà + ' ' + Badge"
+                sql = "SELECT  IdContatto, NomeSocietà + ' ' + ISNULL(Badge, '') as nomesocietà From contatti" & F_IdTipo(C_Conto)
+                sql = sql & vbCrLf & " ORDER BY NomeSocietà + ' ' + ISNULL(Badge, '')"
                 CaricaCB2(DataCombo2, sql, "nomesocietà", "idcontatto")
                 If Not IsNt(C_Contatto) Then
-                    DataCombo2.Text = CaricaValore("contatti", "NomeSocietà + ' ' + Badge", "idcontatto", C_Contatto)
+                    DataCombo2.Text = CaricaValore("contatti", "NomeSocietà + ' ' + ISNULL(Badge, '')", "idcontatto", C_Contatto)
                 End If
             End If
         End If
@@ -191,13 +191,13 @@ Partial Friend Class I_partita_doppia_ConValuta
             'ricerca contatto
             sql = "SELECT  "
             sql = sql & vbCrLf & " IdContatto, "
-            sql = sql & vbCrLf & " NomeSocietà + ' ' + Badge as nomesocietà "
+            sql = sql & vbCrLf & " NomeSocietà + ' ' + ISNULL(Badge, '') as nomesocietà "
             sql = sql & vbCrLf & " From contatti "
             sql = sql & vbCrLf & " where "
             sql = sql & vbCrLf & " nomesocietà like '%" & Controlla_Likestringa((DataCombo2.Text)) & "%' "
             sql = sql & vbCrLf & " or badge like '%" & Controlla_Likestringa((DataCombo2.Text)) & "%' "
             sql = sql & vbCrLf & " or NomeSocietà + ' ' + Badge like '%" & Controlla_Likestringa((DataCombo2.Text)) & "%' "
-            sql = sql & vbCrLf & " ORDER BY NomeSocietà  + ' ' + Badge"
+            sql = sql & vbCrLf & " ORDER BY NomeSocietà  + ' ' + ISNULL(Badge, '')"
             CaricaCB2(DataCombo2, sql, "nomesocietà", "idcontatto")
         End If
     End Sub

@@ -9,7 +9,7 @@ Partial Friend Class I_partita_doppia_ConValuta
             On Error Resume Next
             ' This reload has no "NOT Chiuso = 1" filter, unlike the one in Load, so once the form
             ' is reactivated the list also includes closed contacts.
-            CaricaCB2(DataCombo2, "SELECT  IdContatto, NomeSocietà + ' ' + Badge as nomesocietà From contatti ORDER BY NomeSocietà + ' ' + Badge", "nomesocietà", "idcontatto")
+            CaricaCB2(DataCombo2, "SELECT  IdContatto, NomeSocietà + ' ' + ISNULL(Badge, '') as nomesocietà From contatti ORDER BY NomeSocietà + ' ' + ISNULL(Badge, '')", "nomesocietà", "idcontatto")
         End If
     End Sub
     Private Sub I_partita_doppia_ConValuta_Resize(ByVal eventSender As Object, ByVal eventArgs As System.EventArgs) Handles Me.Resize
@@ -99,7 +99,7 @@ Partial Friend Class I_partita_doppia_ConValuta
         sql = sql & vbCrLf & " )"
         cn.Execute(sql)
 
-        CaricaCB2(DataCombo2, "SELECT  IdContatto, NomeSocietà + ' ' + Badge as nomesocietà From contatti WHERE NOT Chiuso = 1 ORDER BY NomeSocietà + ' ' + Badge", "nomesocietà", "idcontatto")
+        CaricaCB2(DataCombo2, "SELECT  IdContatto, NomeSocietà + ' ' + ISNULL(Badge, '') as nomesocietà From contatti WHERE NOT Chiuso = 1 ORDER BY NomeSocietà + ' ' + ISNULL(Badge, '')", "nomesocietà", "idcontatto")
         CaricaCB2(DcProgetto, "SELECT ID,TitoloBreve From progetti ORDER BY Titolobreve", "TitoloBreve", "id")
         CaricaCB2(ComboSede, "Select * from elencosedi order by città", "Città", "idsede")
         CaricaCB2(ComboSedeAmm, "Select * from elencosedi order by città", "Città", "idsede")
@@ -112,7 +112,7 @@ Partial Friend Class I_partita_doppia_ConValuta
         DataCombo3.Text = CaricaValore("valute", "descrizione", "id", C_Valuta)
         ComboSedeAmm.Text = CaricaValore("elencosedi", "città", "idsede", C_SedeAmm)
         ComboSede.Text = CaricaValore("elencosedi", "città", "idsede", C_SedeCompetenza)
-        DataCombo2.Text = CaricaValore("contatti", "NomeSocietà + ' ' + Badge", "idcontatto", C_Contatto)
+        DataCombo2.Text = CaricaValore("contatti", "NomeSocietà + ' ' + ISNULL(Badge, '')", "idcontatto", C_Contatto)
 
         ' Normally this runs on a table that was just created and is empty. If the DROP and CREATE
         ' both failed because the table already existed, this DELETE still clears the rows left
