@@ -1,6 +1,8 @@
 Partial Class I_partita_doppia_ConValuta
     Inherits System.Windows.Forms.Form
 
+    Private Shared ReadOnly FontGriglia As New Font("Microsoft Sans Serif", 10.2, GraphicsUnit.Pixel)
+
     Private Sub Ridimensiona()
         ' Any error resumes at the next statement, so a failed query still runs on through the
         ' formatting below.
@@ -63,7 +65,7 @@ Partial Class I_partita_doppia_ConValuta
                 ' generates them.
                 column.HeaderCell = New DataGridViewAutoFilterColumnHeaderCell(column.HeaderCell)
                 ' Applica lo stile al font
-                column.DefaultCellStyle.Font = New Font("Microsoft Sans Serif", 10.2, GraphicsUnit.Pixel)
+                column.DefaultCellStyle.Font = FontGriglia
             Next
         End If
         DataGrid2.RowTemplate.Height = 19
