@@ -401,6 +401,8 @@ L0:
                 End If
 
                 rrcd1.Update()
+                ' A failed Update leaves the contact pending: it is dropped and the staging row kept.
+                If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate() : rrcd1.Close() : rrcd0.MoveNext() : Continue Do
                 rrcd1.Close()
 
                 ' The staging row is deleted once written, so rows still in the grid after
