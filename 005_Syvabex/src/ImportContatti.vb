@@ -771,6 +771,8 @@ Errore:
                         MsgBox(.Fields("Nomesocietà").Value)
                     End If
                     .Update()
+                    ' A failed Update leaves the contact pending: it is dropped and the staging row kept.
+                    If .EditMode <> EditModeEnum.adEditNone Then .CancelUpdate() : .Close() : rrcd0.MoveNext() : Continue Do
                     .Close()
 
                     If IsDBNull(rrcd0.Fields("IdTipoAnagraficaOLD").Value) = True Or
