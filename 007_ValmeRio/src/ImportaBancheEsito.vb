@@ -125,8 +125,8 @@ ErrH:
 
             Leggi_TrTipoRigaRH(MyStringa1)
         End While
-        objStreamReader.Close()
 Der1:
+        If objStreamReader IsNot Nothing Then objStreamReader.Close()
         rs = Nothing
         rrcd1.Close()
 
@@ -1387,8 +1387,7 @@ ErrH:
             CommonDialog1Open.FileName = "*.*"
 
             CommonDialog1Open.Filter = "Text files |  *.*"
-            CommonDialog1Open.ShowDialog()
-            If IsNt(CommonDialog1Open.FileName) = False Then
+            If CommonDialog1Open.ShowDialog() = System.Windows.Forms.DialogResult.OK AndAlso IsNt(CommonDialog1Open.FileName) = False Then
 
                 ' From here on, errors go to Aggiorna_Err, which resumes at the next statement
                 ' without a message.
