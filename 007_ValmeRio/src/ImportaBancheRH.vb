@@ -117,8 +117,8 @@ L0:
             If IsNt(linea) Then Continue Do
             Call Leggi_TrTipoRigaRH(linea)
         Loop
-        objStreamReader.Close()
 L0:
+        If objStreamReader IsNot Nothing Then objStreamReader.Close()
         rrcd1.Close()
         Exit Sub
 L1:
@@ -1326,9 +1326,7 @@ L0:
 
             CommonDialog1Open.FileName = "*.*"
             CommonDialog1Open.Filter = "Text files |  *.*"
-            CommonDialog1Open.ShowDialog()
-
-            If Not IsNt(CommonDialog1Open.FileName) Then
+            If CommonDialog1Open.ShowDialog() = System.Windows.Forms.DialogResult.OK AndAlso Not IsNt(CommonDialog1Open.FileName) Then
 
                 ' From here, errors are skipped silently, because L0 resumes at the next statement
                 ' without a message.
