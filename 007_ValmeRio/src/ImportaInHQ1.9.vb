@@ -238,7 +238,6 @@ Partial Module ImportaInHq1
                 ' rrcd1 is reopened with a new query on each pass, so it must be closed here
                 ' first. ADO refuses to open a recordset that is already open.
                 rrcd1.Close()
-prossimo:
 
                 ' A ProgressBar throws if Value goes above Maximum, and the sum of passo steps can
                 ' overshoot it. When the next step would pass Maximum, the bar wraps to 0. myPct
@@ -257,20 +256,13 @@ prossimo:
         End If
 
         ' This is recorded for the current site whether the bulk insert succeeded or the fallback
-        ' ran.
+        ' ran, when no error stopped the import.
         AggiornaSynchro(Identificasede.Id_SedeGlobale, "Import in " & DbOut & " Budget Attività", "")
         Exit Sub
-' Every error shows its message. A row whose write fails is cancelled and skipped; other errors
-' resume at the next statement, so a failing row does not stop the import. The later steps,
-' including AggiornaSynchro, still run.
+' Every error shows its message, closes what is open and stops the import, so it is not logged.
 errori:
         MsgBox(Err.Description)
-        If rrcd1.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then
-            rrcd1.CancelUpdate()
-            rrcd1.Close()
-            Resume prossimo
-        End If
-        Resume Next
+        ChiudiRecordsetImportHq1()
     End Sub
 
 End Module
