@@ -614,6 +614,7 @@ IRPEF1:
                     rrcd4.Fields("AValuta").Value = rrcd4.Fields("importoprelievi").Value * 0
                     rrcd4.Update()
                     SomTotpercarr = SomTotpercarr + percarr
+                    If Math.Round(SomTotpercarr, 2) = 100 Then SomTotpercarr = 100
 
 Stipendi101:
                     ' When IsNothing.IsNt reports percarr as empty, the full charge (100 percent)
@@ -663,11 +664,10 @@ Stipendi101:
                     ' Employer INAIL share for this row, rounded to 2 decimals.
                     arr = (FormatNumber((INAILD * percarr) / 100, 2))
                     ' SomTotpercarr already includes this row (it is added before the charges), so
-                    ' once the shares reach exactly 100 the last row takes INAILD minus what
-                    ' earlier rows got, and the parts add up to INAILD. Example: INAILD 10.01
-                    ' split 30/30/40 gives 3.00, 3.00, then 10.01 - 6.00 = 4.01 instead of 4.00.
-                    ' If the shares never sum to exactly 100, every row keeps its own rounded
-                    ' share.
+                    ' once the shares reach 100, taken to two decimals, the last row takes INAILD
+                    ' minus what earlier rows got, and the parts add up to INAILD. Example: INAILD
+                    ' 10.01 split 30/30/40 gives 3.00, 3.00, then 10.01 - 6.00 = 4.01 instead of
+                    ' 4.00. If the shares never reach 100, every row keeps its own rounded share.
                     If SomTotpercarr = 100 Then arr = INAILD - arr1
                     If Combo1.Text = "Debito" Then
                         rrcd4.Fields("eurodepositi").Value = arr
