@@ -28,8 +28,8 @@ Partial Module I_PD_FondiContab
             .Fields("Transfercharges").Value = 0
             .Fields("NetTransferred").Value = I_PD_Fondi.THqHqNetTransferred.Text
             .Fields("Grossbirr").Value = I_PD_Fondi.THqHqGrossbirr.Text
-            If Not IsNt(I_PD_Fondi.THqHqBankcharges.Text) Then .Fields("Bankcharges").Value = I_PD_Fondi.THqHqBankcharges.Text
-            If I_PD_Fondi.THqHqCheck3.CheckState = CheckState.Unchecked Then
+            If I_PD_Fondi.THqHqBankcharges.Text <> "" Then .Fields("Bankcharges").Value = I_PD_Fondi.THqHqBankcharges.Text
+            If I_PD_Fondi.THqHqCheck3.CheckState = CheckState.Unchecked And I_PD_Fondi.THqHqBankcharges.Text <> "" Then
                 ' With the box unticked, bank charges are stored with their sign reversed.
                 .Fields("Bankcharges").Value = .Fields("Bankcharges").Value * -1
             End If

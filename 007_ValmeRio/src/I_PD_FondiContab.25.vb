@@ -33,9 +33,9 @@ Partial Module I_PD_FondiContab
             .Fields("Transfercharges").Value = 0
             .Fields("NetTransferred").Value = I_PD_Fondi.TLHQNetTransferred.Text
             .Fields("Grossbirr").Value = I_PD_Fondi.TLHQGrossbirr.Text
-            If Not IsNothing.IsNt(I_PD_Fondi.TLHQBankcharges.Text) Then .Fields("Bankcharges").Value = I_PD_Fondi.TLHQBankcharges.Text
+            If I_PD_Fondi.TLHQBankcharges.Text <> "" Then .Fields("Bankcharges").Value = I_PD_Fondi.TLHQBankcharges.Text
             ' An unchecked box stores bank charges as negative, e.g. 25 becomes -25.
-            If I_PD_Fondi.TLHQCheck3.CheckState = CheckState.Unchecked Then .Fields("Bankcharges").Value = .Fields("Bankcharges").Value * -1
+            If I_PD_Fondi.TLHQCheck3.CheckState = CheckState.Unchecked And I_PD_Fondi.TLHQBankcharges.Text <> "" Then .Fields("Bankcharges").Value = .Fields("Bankcharges").Value * -1
             .Fields("Received").Value = I_PD_Fondi.TLHQReceived.Text
             .Fields("ExchangeRate").Value = Math.Round(CDbl(I_PD_Fondi.TLHQExchangeRate.Text), 6)
             ' An empty box leaves any stored transaction number untouched on edit.
