@@ -60,8 +60,8 @@ layout() {
     printf 'Driver=SQL Server;Server=%s;UID=;PWD=;' "$SERVER" > "$c/IndirizzoServerLocal.txt"
     printf '%s' "$SERVER" > "$c/NomeServer.txt"
     printf '%s' "$SERVER" > "$c/NomeServerLocal.txt"
-    cp -n "$ROOT"/007_ValmeRio/Files/* "$c/Files/"
-    cp -n "$ROOT"/007_ValmeRio/Files/{npw,prireno}_locale_sql.mdb "$c/cogedati/"
+    cp -n "$ROOT"/ValmeRio/Files/* "$c/Files/"
+    cp -n "$ROOT"/ValmeRio/Files/{npw,prireno}_locale_sql.mdb "$c/cogedati/"
     # 005's Creadblocale and 008's PrirenoLogon name the print databases with a capital too, as does
     # CaricaTrainingBak.
     for m in npw prireno; do
@@ -87,7 +87,7 @@ server() {
 
 # On a server that holds no company yet, the programs have nothing to open: the start makes the
 # company register (as 008's installer makes it) and one company, "Azienda Demo", whose tables are
-# those of 007's schema builder (007_ValmeRio/Files/Azienda.sql), with its head office and, as
+# those of 007's schema builder (ValmeRio/Files/Azienda.sql), with its head office and, as
 # CaricaTrainingBak registers a company, the print database npw_locale_sql.mdb.
 demo() {
     cat > "$RUN/demo.csx" <<CSX
@@ -106,7 +106,7 @@ var reg = new SqlConnection(server + "CoGeDatiAzienda"); reg.Open();
 if (System.Convert.ToInt32(new SqlCommand("SELECT count(*) FROM link_programma", reg).ExecuteScalar()) == 0) {
     new SqlCommand("CREATE DATABASE [CogeDatiDemo]", master).ExecuteNonQuery();
     var az = new SqlConnection(server + "CogeDatiDemo"); az.Open();
-    foreach (var batch in System.Text.RegularExpressions.Regex.Split(System.IO.File.ReadAllText("$ROOT/007_ValmeRio/Files/Azienda.sql"), @"^GO\s*$", System.Text.RegularExpressions.RegexOptions.Multiline))
+    foreach (var batch in System.Text.RegularExpressions.Regex.Split(System.IO.File.ReadAllText("$ROOT/ValmeRio/Files/Azienda.sql"), @"^GO\s*$", System.Text.RegularExpressions.RegexOptions.Multiline))
         if (batch.Trim().Length > 0) new SqlCommand(batch, az).ExecuteNonQuery();
     new SqlCommand("INSERT INTO sede (IdSede, Città, IdStato) VALUES (1, N'Roma', 1)", az).ExecuteNonQuery();
     var add = new SqlCommand("INSERT INTO link_programma (NomeAzienda, dbname, Nserver, npw_access, npw_sql) VALUES (@n, @d, @s, @m, @m)", reg);
@@ -120,7 +120,7 @@ CSX
 
 program() {
     local exe
-    exe=$(ls "$ROOT"/0*/src/bin/Debug/"$1".exe 2>/dev/null | head -1)
+    exe=$(ls "$ROOT/$1"/src/bin/Debug/"$1".exe 2>/dev/null | head -1)
     [ -n "$exe" ] || { echo "no program $1 (build first: ./run.sh build)" >&2; exit 2; }
     echo "$exe"
 }

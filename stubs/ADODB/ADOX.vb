@@ -1,7 +1,7 @@
 ' Stand-in for the ADOX COM library (Catalog, Tables, Table, Properties) as the parts'
 ' CollegaTabelleLinked calls it on the Access print database. There is no Access engine here: an
 ' Access file, as this library's Connection opens it for the ACE/Jet provider, is a text file
-' holding its catalogue (007_ValmeRio/Files/npw_locale_sql.mdb says how). A catalog on such a
+' holding its catalogue (ValmeRio/Files/npw_locale_sql.mdb says how). A catalog on such a
 ' connection lists its tables; a table's Properties are the Jet provider's table properties in the
 ' provider's order (Properties(5) is the link's connect string); setting a property's value writes
 ' the file at once, as ADOX writes the database.
