@@ -1,6 +1,6 @@
 Imports Xunit
 
-Public Class SvisteIssue66fTests
+Public Class SvisteAggiornamentoAziendeTests
 
     ''' <summary>The first upgrade of a company that has no AbilitaTabs table yet builds it with
     ''' its 27 tab rows; the step's flag is set before it runs, so a failure is never retried.</summary>
