@@ -1,6 +1,6 @@
 Imports Xunit
 
-Public Class SvisteIssue66gTests
+Public Class SvisteDonazioniTests
 
     Private Const Inviate As String = "CREATE TABLE DonazioniInviate (idAutonumber int NOT NULL IDENTITY(1,1), idDonazione int NOT NULL, Donazione Decimal (18,2) NOT NULL DEFAULT (0), DataInizio smalldatetime NULL, DataFine smalldatetime NULL, Dono DECIMAL (18,2) NULL)"
 
