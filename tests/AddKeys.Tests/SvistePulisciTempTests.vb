@@ -1,9 +1,9 @@
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 66 in AddKeys' work-table sweep.
+''' Slips in AddKeys' work-table sweep.
 ''' </summary>
-Public Class SvisteIssue66hTests
+Public Class SvistePulisciTempTests
 
     ''' <summary>PulisciTemp on a company whose connection has dropped cannot open its list of work
     ''' tables; it ends instead of looping on the list forever.</summary>
