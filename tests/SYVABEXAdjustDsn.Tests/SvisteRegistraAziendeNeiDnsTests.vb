@@ -4,10 +4,10 @@ Imports System.Reflection
 Imports Xunit
 
 ''' <summary>
-''' Slips of FormRegistraAziendeNeiDns that issue 50 mends, seen as a user meets them: fields
+''' Slips of FormRegistraAziendeNeiDns, seen as a user meets them: fields
 ''' typed and ended by Enter in the form's tab order, against the SQL Server stand-in.
 ''' </summary>
-Public Class SvisteIssue50cTests
+Public Class SvisteRegistraAziendeNeiDnsTests
     Private Shared ReadOnly Forma As Type = Assembly.Load("SYVABEXAdjustDsn").GetType("SYVABEXAdjustDsn.FormRegistraAziendeNeiDns")
     Private Shared ReadOnly Server As String = File.ReadAllText("C:/coge/NomeServer.txt").Trim()
 
