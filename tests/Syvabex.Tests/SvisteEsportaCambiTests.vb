@@ -3,10 +3,10 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 40 on a path of 005 only: the rate tables' text export of the Synchro menu
+''' Slips on a path of 005 only: the rate tables' text export of the Synchro menu
 ''' (Avvio_esporta).
 ''' </summary>
-Public Class SvisteIssue40aTests
+Public Class SvisteEsportaCambiTests
     Implements IClassFixture(Of Azienda), IDisposable
 
     Private ReadOnly Ditta As Azienda
