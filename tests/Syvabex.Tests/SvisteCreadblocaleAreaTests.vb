@@ -2,10 +2,10 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Synchro jobs of 005 that stopped on a slip of the program's own code (issue 40): the database of
+''' Synchro jobs of 005 that stopped on a slip of the program's own code: the database of
 ''' a geographic area did not find the area's main office.
 ''' </summary>
-Public Class SvisteIssue40bTests
+Public Class SvisteCreadblocaleAreaTests
     Implements IClassFixture(Of Azienda), IDisposable
 
     Private ReadOnly Ditta As Azienda
