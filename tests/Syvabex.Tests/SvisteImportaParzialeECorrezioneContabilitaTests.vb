@@ -2,11 +2,11 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 40 in 005's jobs: the import of a branch's projects (ImportaParziale, opened as
+''' Slips in 005's jobs: the import of a branch's projects (ImportaParziale, opened as
 ''' the import menu opens it once the branch's backup is restored as CogeDatiSynchro + computer) and
 ''' the journal correction (Correzione_contabilità).
 ''' </summary>
-Public Class SvisteIssue40cTests
+Public Class SvisteImportaParzialeECorrezioneContabilitaTests
     Implements IClassFixture(Of Azienda), IDisposable
 
     Private ReadOnly Ditta As Azienda
