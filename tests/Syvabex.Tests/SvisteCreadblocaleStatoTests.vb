@@ -2,9 +2,9 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of 005's own code that issue 50 mends, seen through the forms as the user reaches them.
+''' Slips of 005's own code, seen through the forms as the user reaches them.
 ''' </summary>
-Public Class SvisteIssue50cTests
+Public Class SvisteCreadblocaleStatoTests
     Implements IClassFixture(Of Azienda), IDisposable
 
     Private ReadOnly Ditta As Azienda
