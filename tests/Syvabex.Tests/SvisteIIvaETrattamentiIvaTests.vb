@@ -3,10 +3,10 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 50 in 005's VAT entry (I_Iva, typed as IvaTests types an invoice, through its own
+''' Slips in 005's VAT entry (I_Iva, typed as IvaTests types an invoice, through its own
 ''' setup and steps reached by name) and in the VAT treatments (I_TrattamentoIva).
 ''' </summary>
-Public Class SvisteIssue50dTests
+Public Class SvisteIIvaETrattamentiIvaTests
     Implements IClassFixture(Of Azienda), IDisposable
 
     Private ReadOnly Ditta As Azienda
