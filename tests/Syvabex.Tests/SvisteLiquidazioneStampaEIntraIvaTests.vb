@@ -2,12 +2,12 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 50 in 005's VAT jobs: the final periodic settlement (I_IvaPreparaStampe's
+''' Slips in 005's VAT jobs: the final periodic settlement (I_IvaPreparaStampe's
 ''' Command9, which fills LiquidazioneIva) and the final register print (I_Iva_stamparegistri's
 ''' Command6, which moves the register's counters on), on purchase register 1 of a company made on
 ''' the stand-in.
 ''' </summary>
-Public Class SvisteIssue50eTests
+Public Class SvisteLiquidazioneStampaEIntraIvaTests
     Implements IClassFixture(Of Azienda), IDisposable
 
     Private ReadOnly Ditta As Azienda
