@@ -2,9 +2,9 @@ Imports System.IO
 Imports System.Windows.Forms
 Imports Xunit
 
-''' <summary>Issue 50's mends of the e-invoice import (ImportaFE), through the form's own code on a
+''' <summary>Mends of the e-invoice import (ImportaFE), through the form's own code on a
 ''' company made from Azienda.sql.</summary>
-Public Class SvisteIssue50fTests
+Public Class SvisteImportaFETests
     Implements IClassFixture(Of AziendaDaSchema), IDisposable
 
     Private ReadOnly Ditta As AziendaDaSchema
@@ -142,9 +142,9 @@ Public Class SvisteIssue50fTests
     End Sub
 End Class
 
-''' <summary>Issue 50's mends of the VAT invoice edit (Avvio_Iva > Command2, I_Iva_Modifica and
+''' <summary>Mends of the VAT invoice edit (Avvio_Iva > Command2, I_Iva_Modifica and
 ''' I_Iva_ModificaModifica) on a company made on the stand-in, through the forms' own code.</summary>
-Public Class SvisteIssue50fIvaTests
+Public Class SvisteIIvaModificaTests
     Implements IClassFixture(Of Azienda), IDisposable
 
     Private ReadOnly Ditta As Azienda
