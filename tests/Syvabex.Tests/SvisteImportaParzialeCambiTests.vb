@@ -2,9 +2,9 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' A slip of issue 52 in 005's own copy of the import from an office (ImportaParziale).
+''' A slip in 005's own copy of the import from an office (ImportaParziale).
 ''' </summary>
-Public Class SvisteIssue52dTests
+Public Class SvisteImportaParzialeCambiTests
     Implements IClassFixture(Of Azienda), IDisposable
 
     Private ReadOnly Ditta As Azienda
