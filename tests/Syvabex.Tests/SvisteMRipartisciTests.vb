@@ -2,11 +2,11 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 54 in the split of a cost to other projects (M_Ripartisci, as the import of the
+''' Slips in the split of a cost to other projects (M_Ripartisci, as the import of the
 ''' purchase invoices opens it), on a company with a cost account, a bank and the transit account
 ''' of the splits.
 ''' </summary>
-Public Class SvisteIssue54aTests
+Public Class SvisteMRipartisciTests
     Implements IClassFixture(Of Azienda), IDisposable
 
     Private ReadOnly Ditta As Azienda
