@@ -2,10 +2,10 @@ Imports System.IO
 Imports System.Windows.Forms
 Imports Xunit
 
-''' <summary>Issue 68's mends of the e-invoice import (ImportaFE) and of the receipts' VAT
+''' <summary>Mends of the e-invoice import (ImportaFE) and of the receipts' VAT
 ''' treatment (TraivaCorrispettivi), through the forms' own code on a company made from
 ''' Azienda.sql.</summary>
-Public Class SvisteIssue68aTests
+Public Class SvisteImportaFERitenuteECorrispettiviTests
     Implements IClassFixture(Of AziendaDaSchema), IDisposable
 
     Private ReadOnly Ditta As AziendaDaSchema
