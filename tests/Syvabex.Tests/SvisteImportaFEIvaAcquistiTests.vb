@@ -3,10 +3,10 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 68 in the import of the purchase e-invoices of the VAT menu (ImportaFEIVA_ACQ):
+''' Slips in the import of the purchase e-invoices of the VAT menu (ImportaFEIVA_ACQ):
 ''' how it reads an invoice into its staging table, and the supplier lists it shows.
 ''' </summary>
-Public Class SvisteIssue68bTests
+Public Class SvisteImportaFEIvaAcquistiTests
     Implements IClassFixture(Of Azienda), IDisposable
 
     Private ReadOnly Ditta As Azienda
