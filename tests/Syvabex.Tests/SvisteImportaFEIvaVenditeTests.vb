@@ -3,11 +3,11 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 68 in the import of a sales e-invoice (ImportaFEIVA_VEN, opened from the VAT
+''' Slips in the import of a sales e-invoice (ImportaFEIVA_VEN, opened from the VAT
 ''' menu): the reading of the file (LeggiFE, SotituisciDes) and the registration date a VAT
 ''' register gives (CaricaDataReg).
 ''' </summary>
-Public Class SvisteIssue68cTests
+Public Class SvisteImportaFEIvaVenditeTests
     Implements IClassFixture(Of Azienda), IDisposable
 
     Private ReadOnly Ditta As Azienda
