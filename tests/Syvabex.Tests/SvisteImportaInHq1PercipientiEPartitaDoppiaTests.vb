@@ -1,10 +1,10 @@
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 68 in 005's import from another office (ImportaInHq1): the payees' tax lines and
+''' Slips in 005's import from another office (ImportaInHq1): the payees' tax lines and
 ''' the report lock of the journal rows, as ImportaParziale brings them from the synchro database.
 ''' </summary>
-Public Class SvisteIssue68fTests
+Public Class SvisteImportaInHq1PercipientiEPartitaDoppiaTests
     Implements IClassFixture(Of Azienda), IDisposable
 
     Private ReadOnly Ditta As Azienda
@@ -29,7 +29,7 @@ Public Class SvisteIssue68fTests
     <Fact>
     Public Sub LaRitenutaImportataDueVolteNonSiRaddoppia()
         Azienda.Sql(Ditta.Db, "insert into PercipientiTesta (IDContatto, ComodoAutoNumberSede, idSedeLocale) values (5, 7001, 2)")
-        Dim sy = SvisteIssue68dTests.Synchro(Ditta.Db, 2.0)
+        Dim sy = SvisteImportaInHq1AreeBusteBancheTests.Synchro(Ditta.Db, 2.0)
         Azienda.Sql(sy, "insert into PercipientiIrpef (idPercipienti, idConto, ImportoDare, ImportoAvere, idSede, ComodoautonumberSede, IdSedeLocale) values (1, 400, 50, 0, 2, 7001, 2)")
         For volta = 1 To 2
             Azienda.ModaliChiuse(Sub() Azienda.Chiama("ImportaInHq1", "Import_PercipientiIrpef", Ditta.Db, sy))
@@ -43,7 +43,7 @@ Public Class SvisteIssue68fTests
     <Fact>
     Public Sub IlBloccoDelReportDellaSedeArrivaInSede()
         Azienda.Sql(Ditta.Db, "insert into partitadoppia (NumeroTransazione, IdSede, DataTransazione, DataReport, IdConto, IdProgetto, IdProgettoRendiconto, EuroDepositi, EuroPrelievi, ComodoAutoNumberSede, idSedeLocale, ReportLocked, IsoValuta) values (90, 2, @p0, @p0, 400, 10000002, 10000002, 100, 0, 8001, 2, 0, 'EUR')", New Date(2024, 5, 10))
-        Dim sy = SvisteIssue68dTests.Synchro(Ditta.Db, 2.0)
+        Dim sy = SvisteImportaInHq1AreeBusteBancheTests.Synchro(Ditta.Db, 2.0)
         Azienda.Sql(sy, "update partitadoppia set ReportLocked = 1, IsoValuta = 'KES' where ComodoAutoNumberSede = 8001")
         Azienda.ModaliChiuse(Sub() Azienda.Chiama("ImportaInHq1", "AggiornaLggReportLocked", 10000002.0, New Date(2024, 5, 1), New Date(2024, 5, 31), Ditta.Db, sy))
         Dim r = Azienda.Sql(Ditta.Db, "select ReportLocked, IsoValuta from partitadoppia where ComodoAutoNumberSede = 8001")
@@ -58,7 +58,7 @@ Public Class SvisteIssue68fTests
     <Fact>
     Public Sub IlMeseDellUltimaRegistrazioneSiSostituisce()
         Azienda.Sql(Ditta.Db, "insert into partitadoppia (NumeroTransazione, IdSede, DataTransazione, DataReport, IdConto, IdProgetto, IdProgettoRendiconto, EuroDepositi, EuroPrelievi, ComodoAutoNumberSede, idSedeLocale) values (95, 2, @p0, @p0, 400, 10000002, 10000002, 30, 0, 8002, 2)", New Date(2024, 5, 20))
-        Dim sy = SvisteIssue68dTests.Synchro(Ditta.Db, 2.0)
+        Dim sy = SvisteImportaInHq1AreeBusteBancheTests.Synchro(Ditta.Db, 2.0)
         Azienda.Campo("Identificasede", "Id_SedeGlobale") = 1.0
         Azienda.Campo("ImportaInHq1", "arrInd") = New Double() {2}
         Azienda.Campo("ImportaInHq1", "NumInd") = 0.0

@@ -1,11 +1,11 @@
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 68 in 005's import from another office (ImportaInHq1), as ImportaParziale runs
+''' Slips in 005's import from another office (ImportaInHq1), as ImportaParziale runs
 ''' it: the company's backup restored as this computer's synchro database, office 2's rows added
 ''' there, then imported into the company.
 ''' </summary>
-Public Class SvisteIssue68dTests
+Public Class SvisteImportaInHq1AreeBusteBancheTests
     Implements IClassFixture(Of Azienda), IDisposable
 
     Private ReadOnly Ditta As Azienda
