@@ -1,11 +1,11 @@
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 68 in 005's import from an office's synchro copy (ImportaInHq1), driven as
+''' Slips in 005's import from an office's synchro copy (ImportaInHq1), driven as
 ''' ImportaParziale drives it: the company open, cn_Synchro open on the server, the synchro copy a
 ''' database of its own.
 ''' </summary>
-Public Class SvisteIssue68eTests
+Public Class SvisteImportaInHq1ExtraComuniNoteTests
     Implements IClassFixture(Of Azienda), IDisposable
 
     Private ReadOnly Ditta As Azienda
