@@ -3,9 +3,9 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 68 in 005's own copy of the import from an office (ImportaParziale).
+''' Slips in 005's own copy of the import from an office (ImportaParziale).
 ''' </summary>
-Public Class SvisteIssue68gTests
+Public Class SvisteImportaParzialeBudgetEDateInvioTests
     Implements IClassFixture(Of Azienda), IDisposable
 
     Private ReadOnly Ditta As Azienda
