@@ -1,12 +1,12 @@
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 40 in 002's admin forms, through the forms' own code on a company with the
+''' Slips in 002's admin forms, through the forms' own code on a company with the
 ''' tables of 007's schema builder: a state's currency (stati) and the company's payment terms
 ''' (FrmDatiAzienda).
 ''' </summary>
 <Collection("Programma")>
-Public Class SvisteIssue40cTests
+Public Class SvisteStatiEDatiAziendaTests
     Private Shared ReadOnly Ditta As String = NuovaAzienda("AziendaCompleta.sql")
 
     ''' <summary>stati: a state's currency, edited on a company with no currency yet, is its first
