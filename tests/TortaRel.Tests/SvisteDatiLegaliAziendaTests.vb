@@ -1,11 +1,11 @@
 Imports Xunit
 
 ''' <summary>
-''' A slip of issue 47 in 002's company data (FrmDatiAzienda), through the form's own code on a
+''' A slip in 002's company data (FrmDatiAzienda), through the form's own code on a
 ''' company with the tables of 007's schema builder.
 ''' </summary>
 <Collection("Programma")>
-Public Class SvisteIssue47dTests
+Public Class SvisteDatiLegaliAziendaTests
     Private Shared ReadOnly Ditta As String = NuovaAzienda("AziendaCompleta.sql")
 
     ''' <summary>FrmDatiAzienda: the legal data typed (governing body, legal representative, capital,
