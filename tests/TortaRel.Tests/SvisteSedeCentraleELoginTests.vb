@@ -1,11 +1,11 @@
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 50 in 002, through the forms' own code on a company with the tables of 007's
+''' Slips in 002, through the forms' own code on a company with the tables of 007's
 ''' schema builder.
 ''' </summary>
 <Collection("Programma")>
-Public Class SvisteIssue50aTests
+Public Class SvisteSedeCentraleELoginTests
     Private Shared ReadOnly Ditta As String = NuovaAzienda("AziendaCompleta.sql")
 
     Shared Sub New()
