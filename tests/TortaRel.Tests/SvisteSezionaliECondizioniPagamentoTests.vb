@@ -1,12 +1,12 @@
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 50 in 002's admin forms, through the forms' own code on a company with the
+''' Slips in 002's admin forms, through the forms' own code on a company with the
 ''' tables of 007's schema builder: a VAT register edited, and an amount typed with a leading
 ''' thousands separator.
 ''' </summary>
 <Collection("Programma")>
-Public Class SvisteIssue50bTests
+Public Class SvisteSezionaliECondizioniPagamentoTests
     Private Shared ReadOnly Ditta As String = NuovaAzienda("AziendaCompleta.sql")
 
     ''' <summary>I_Iva_sezionali: the register picked in the grid, its description changed and
