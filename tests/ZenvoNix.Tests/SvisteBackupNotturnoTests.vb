@@ -2,8 +2,8 @@ Imports System.Data.SqlClient
 Imports System.IO
 Imports Xunit
 
-''' <summary>Issue 50: 001's nightly backup with a registered company whose database is gone.</summary>
-Public Class SvisteIssue50aTests
+''' <summary>001's nightly backup with a registered company whose database is gone.</summary>
+Public Class SvisteBackupNotturnoTests
     Private Shared ReadOnly Server As String = File.ReadAllText("C:/coge/NomeServer.txt").Trim()
 
     Private Shared Sub Sql(db As String, testo As String, ParamArray valori() As Object)
@@ -30,7 +30,7 @@ Public Class SvisteIssue50aTests
         Sql("cogedatiazienda", "INSERT INTO link_programma (NomeAzienda, dbname) VALUES ('Ditta Buona', @p0)", buono)
         Sql("cogedatiazienda", "INSERT INTO link_programma (NomeAzienda, dbname) VALUES ('Ditta Chiusa', @p0)", "Zn" & Guid.NewGuid().ToString("N").Substring(0, 8))
 
-        Dim info As New ProcessStartInfo("mono", """" & Path.Combine(Path.GetDirectoryName(GetType(SvisteIssue50aTests).Assembly.Location), "ZenvoNix.exe") & """") With {.UseShellExecute = False}
+        Dim info As New ProcessStartInfo("mono", """" & Path.Combine(Path.GetDirectoryName(GetType(SvisteBackupNotturnoTests).Assembly.Location), "ZenvoNix.exe") & """") With {.UseShellExecute = False}
         Using p = Process.Start(info)
             If Not p.WaitForExit(60000) Then p.Kill()
             Assert.True(p.HasExited AndAlso p.ExitCode = 0, "ZenvoNix did not end by itself")
