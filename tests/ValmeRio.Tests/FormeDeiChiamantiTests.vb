@@ -2,7 +2,7 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' The forms that ValmeRio's code opens and fills but that no file held (issue 11), each from the
+''' The forms that ValmeRio's code opens and fills but that no file held, each from the
 ''' menu that opens it, with the module code that writes on it; the forms joined to a twin
 ''' (ElaboraForfaitProgetto, NoteDebitoProgettoInser); the rate conversion of CambiUtilizza, which
 ''' came back with them.
