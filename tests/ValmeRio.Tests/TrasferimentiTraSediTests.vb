@@ -147,7 +147,7 @@ Public Class TrasferimentiTraSediTests
         Dim n = Registra("TransfersHQCompensazioni", Compensazione("25/03/2024"))
         Dim f = Correggi(n(0), "TransfersHQCompensazioniCorr")
         Assert.Equal("Compensazione", Controllo(f, "Descrizione").Text)
-        ' The amount typed and confirmed with Enter is formatted by the form (issue 14's handler).
+        ' The amount typed and confirmed with Enter is formatted by the form.
         Compila(f, "AmountInCurrency=40", "AmountInCurrency^")
         Assert.Equal("40,00", Controllo(f, "AmountInCurrency").Text)
         Compila(f, "NetTransferred=40", "grossbirr=40", "received=40", "CambiatiInforEuro=40", "grossbirr!", "DcSpese?")
