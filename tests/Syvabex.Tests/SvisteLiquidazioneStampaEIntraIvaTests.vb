@@ -43,7 +43,7 @@ Public Class SvisteLiquidazioneStampaEIntraIvaTests
         Dim riga = "INSERT INTO partitadoppia (NumeroTransazione, DataTransazione, IDContatto, SezIva, TipoIva, NumeroFattura, DataFattura, TraIva, Aliquota, QuotaDeduzione, EuroDepositi, EuroPrelievi, ImportoDepositi, ImportoPrelievi, IdSede) VALUES (@p0, @p1, @p2, 1, @p3, @p0, @p1, (SELECT IdAutoNumber FROM IvaTrattamento WHERE Tipo = @p4), @p5, 100, @p6, @p7, @p8, @p9, 1)"
         Dim a = tipo = "A"
         For Each r In {({1, 7, 0, 1.22D, -1}), ({2, 0, 22, 1D, 1}), ({99, 0, 22, 0.22D, 1})}
-            Dim e = euro * CDec(r(3)), v = valuta * CDec(r(3))
+            Dim e = euro * r(3), v = valuta * r(3)
             Dim dare = (CInt(r(4)) > 0) = a
             Dati(riga, transazione, data, r(1), tipo, r(0), r(2), If(dare, e, 0D), If(dare, 0D, e), If(dare, v, 0D), If(dare, 0D, v))
         Next
