@@ -2,11 +2,11 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 40 in ValmeRio's forms: the head office's payslip entry, the budget's view, the
+''' Slips in ValmeRio's forms: the head office's payslip entry, the budget's view, the
 ''' review of a locked posting, the Extra ledger's posting and the Excel imports and exports of the
 ''' Utilities.
 ''' </summary>
-Public Class SvisteIssue40aTests
+Public Class SvisteMaschereTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
