@@ -2,10 +2,10 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Jobs of ValmeRio that stopped or came out wrong on a slip of the program's own code (issue 40):
+''' Jobs of ValmeRio that stopped or came out wrong on a slip of the program's own code:
 ''' the rates of the import from another office, a payroll rule.
 ''' </summary>
-Public Class SvisteIssue40bTests
+Public Class SvisteImportaParzialeEBustaPagaTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
