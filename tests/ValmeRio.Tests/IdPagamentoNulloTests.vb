@@ -7,7 +7,7 @@ Imports Xunit
 ''' offices, projects and accounts of Contabilita, a cost account and the transit account of the
 ''' splits: a second split of a split cost, the correction of a split, the extra ledger's start.
 ''' </summary>
-Public Class Issue46Tests
+Public Class IdPagamentoNulloTests
     Inherits Contabilita
     Implements IClassFixture(Of AziendaNuova)
 
