@@ -2,10 +2,10 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Issue 47: the head office's payslip entry, whose line and amount boxes had event methods that
+''' The head office's payslip entry, whose line and amount boxes had event methods that
 ''' nothing joined, and the payslip print of a payslip in a currency.
 ''' </summary>
-Public Class SvisteIssue47aTests
+Public Class SvisteBustePagaTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
