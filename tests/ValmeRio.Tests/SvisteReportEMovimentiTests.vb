@@ -2,11 +2,11 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Jobs of ValmeRio that came out wrong on a slip of the program's own code (issue 47): the budget
+''' Jobs of ValmeRio that came out wrong on a slip of the program's own code: the budget
 ''' reports in currency, the contacts of a type, the extra ledger's transaction, the transfers'
 ''' ledger totals, the splits' balances.
 ''' </summary>
-Public Class SvisteIssue47bTests
+Public Class SvisteReportEMovimentiTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
