@@ -2,10 +2,10 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Issue 47: the loops that select a grid row by its index and then read the grid's CurrentRow,
+''' The loops that select a grid row by its index and then read the grid's CurrentRow,
 ''' which selecting a row does not move in .NET.
 ''' </summary>
-Public Class SvisteIssue47cTests
+Public Class SvisteImportaDaFileXlsDaltalorTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
