@@ -1,10 +1,10 @@
 Imports Xunit
 
 ''' <summary>
-''' A slip of issue 50 in 007's copy of the start-up updates: the trimming of duplicate project
+''' A slip in 007's copy of the start-up updates: the trimming of duplicate project
 ''' areas that the import (Avvio_importa) runs through AlterTable4Ets.
 ''' </summary>
-Public Class SvisteIssue50bTests
+Public Class SvisteAlterTable4EtsTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
