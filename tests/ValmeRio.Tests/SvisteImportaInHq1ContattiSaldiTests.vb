@@ -1,11 +1,11 @@
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 52 in the import from an office's synchro copy (ImportaInHq1), driven as
+''' Slips in the import from an office's synchro copy (ImportaInHq1), driven as
 ''' ImportaParziale drives it: the company open, cn_Synchro open on the server, the synchro copy a
 ''' database of its own.
 ''' </summary>
-Public Class SvisteIssue52aTests
+Public Class SvisteImportaInHq1ContattiSaldiTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
