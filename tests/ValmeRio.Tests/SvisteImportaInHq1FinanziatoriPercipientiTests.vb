@@ -1,11 +1,11 @@
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 52 in 007's import from the synchronisation database (ImportaInHq1), run as the
+''' Slips in 007's import from the synchronisation database (ImportaInHq1), run as the
 ''' menu ImportaParziale runs a step: cn_Synchro opened on the server, StringaSynchro naming the
 ''' synchro database, the company as the target.
 ''' </summary>
-Public Class SvisteIssue52bTests
+Public Class SvisteImportaInHq1FinanziatoriPercipientiTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
