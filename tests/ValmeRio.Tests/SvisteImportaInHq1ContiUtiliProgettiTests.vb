@@ -1,10 +1,10 @@
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 52 in 007's import from another office (ImportaInHq1): the useful accounts
+''' Slips in 007's import from another office (ImportaInHq1): the useful accounts
 ''' table and the projects, as ImportaParziale brings them from the synchro database.
 ''' </summary>
-Public Class SvisteIssue52cTests
+Public Class SvisteImportaInHq1ContiUtiliProgettiTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
