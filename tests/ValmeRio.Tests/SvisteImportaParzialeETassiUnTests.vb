@@ -2,10 +2,10 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 52 in the import from an office (ImportaParziale) and in the import of the UN
+''' Slips in the import from an office (ImportaParziale) and in the import of the UN
 ''' exchange-rate files (ImportaTassiUn).
 ''' </summary>
-Public Class SvisteIssue52dTests
+Public Class SvisteImportaParzialeETassiUnTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
