@@ -2,11 +2,11 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 52 in ValmeRio's forms: the local staff charges copied into the payslip
+''' Slips in ValmeRio's forms: the local staff charges copied into the payslip
 ''' standards on closing LocalStaffBasicTable, the rate periods that closing InsValute makes, and
 ''' the totals frame of a posting's review (M_MovimentiMae).
 ''' </summary>
-Public Class SvisteIssue52eTests
+Public Class SvisteOneriCambiTotaliTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
