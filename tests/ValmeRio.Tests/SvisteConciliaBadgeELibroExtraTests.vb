@@ -2,10 +2,10 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 52 in the badge reconciliation (M_ConciliaBadgeCosti) and the Extra ledger's
+''' Slips in the badge reconciliation (M_ConciliaBadgeCosti) and the Extra ledger's
 ''' posting (M_Partitadoppia_Extra).
 ''' </summary>
-Public Class SvisteIssue52fTests
+Public Class SvisteConciliaBadgeELibroExtraTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
