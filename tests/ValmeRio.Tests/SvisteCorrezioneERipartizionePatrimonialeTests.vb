@@ -2,11 +2,11 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 52 in the journal correction form (M_Partitadoppia_errori), whose grid saves an
+''' Slips in the journal correction form (M_Partitadoppia_errori), whose grid saves an
 ''' edited cell of a transaction's line at once (DataGrid2_CellEndEdit), and in the split of a
 ''' balance-sheet line across projects (M_Partitadoppia_RipartisciPatr).
 ''' </summary>
-Public Class SvisteIssue52gTests
+Public Class SvisteCorrezioneERipartizionePatrimonialeTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
