@@ -2,10 +2,10 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 52 in the cost split (RipartizioneSpese > M_Partitadoppia_Ripartisci), on the
+''' Slips in the cost split (RipartizioneSpese > M_Partitadoppia_Ripartisci), on the
 ''' company of Contabilita with a cost account and the transit account of the splits.
 ''' </summary>
-Public Class SvisteIssue52hTests
+Public Class SvisteRipartizioneSpeseTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
