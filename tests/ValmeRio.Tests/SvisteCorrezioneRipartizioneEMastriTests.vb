@@ -2,11 +2,11 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 54 in the correction of a split over several rows (M_RipartisciCorMR, as
+''' Slips in the correction of a split over several rows (M_RipartisciCorMR, as
 ''' Correggi_Contabilità opens it), on the company of Contabilita with a cost account and the
 ''' transit account of the splits.
 ''' </summary>
-Public Class SvisteIssue54bTests
+Public Class SvisteCorrezioneRipartizioneEMastriTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
