@@ -1,10 +1,10 @@
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 54 in 007's start-up updates (ModUpdateDb) and in the balance-sheet report
+''' Slips in 007's start-up updates (ModUpdateDb) and in the balance-sheet report
 ''' (ModuleBilanci).
 ''' </summary>
-Public Class SvisteIssue54cTests
+Public Class SvisteModUpdateDbEBilanciTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
