@@ -2,10 +2,10 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 54 in the balance attachments (ModuleBilancioAllegati) and in the SAL movements
+''' Slips in the balance attachments (ModuleBilancioAllegati) and in the SAL movements
 ''' form (MovimentiSAL).
 ''' </summary>
-Public Class SvisteIssue54dTests
+Public Class SvisteAllegatiBilancioEMovimentiSalTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
