@@ -2,10 +2,10 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 54 in the movements' filter (MovimentiFiltri_Pd) and in the review of the opening
+''' Slips in the movements' filter (MovimentiFiltri_Pd) and in the review of the opening
 ''' entries (Movimenti_Apertura), on the company of Contabilita.
 ''' </summary>
-Public Class SvisteIssue54eTests
+Public Class SvisteIntroitiEMovimentiAperturaTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
