@@ -2,10 +2,10 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 54 in the movements' list of the books (MovimentiFiltri_Pd): the error checks'
+''' Slips in the movements' list of the books (MovimentiFiltri_Pd): the error checks'
 ''' list, a reference typed in the list, the AICS list of an account in two areas.
 ''' </summary>
-Public Class SvisteIssue54fTests
+Public Class SvisteMovimentiFiltriPdTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
