@@ -2,11 +2,11 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 54 in the funds' movements (MovimentiFondi) and in the extra ledger's movements
+''' Slips in the funds' movements (MovimentiFondi) and in the extra ledger's movements
 ''' (MovimentiFiltri_PdExtra): a start date given without an end date, the project charges added
 ''' with no project chosen, the partial balances by project and the account reconciliation.
 ''' </summary>
-Public Class SvisteIssue54gTests
+Public Class SvisteMovimentiFondiEContabilitaExtraTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
