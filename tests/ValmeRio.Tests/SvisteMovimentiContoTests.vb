@@ -2,10 +2,10 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 54 in the account movement lists (Movimenti_conto_1, Movimenti_contoExtra,
+''' Slips in the account movement lists (Movimenti_conto_1, Movimenti_contoExtra,
 ''' Movimenti_Mae), on the company of Contabilita with its bank account 100.
 ''' </summary>
-Public Class SvisteIssue54hTests
+Public Class SvisteMovimentiContoTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
