@@ -2,11 +2,11 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 56 in the account movements (Movimenti_conto_1), the transfers' ledger
+''' Slips in the account movements (Movimenti_conto_1), the transfers' ledger
 ''' (Movimenti_mastri_trasf) and the project's first date (F_DataMinProgetto), on the company of
 ''' Contabilita with its bank accounts 100 and 110 and the transfers account 200.
 ''' </summary>
-Public Class SvisteIssue56aTests
+Public Class SvisteMovimentiContoEMastriTrasfTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
