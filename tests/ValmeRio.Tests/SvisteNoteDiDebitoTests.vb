@@ -2,11 +2,11 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 56 in the debit notes (NoteDebitoProgetto, NoteDebitoProgettoCorreggi,
+''' Slips in the debit notes (NoteDebitoProgetto, NoteDebitoProgettoCorreggi,
 ''' NoteDebitoTutte, NoteDiDebitoModifica), on the company of Contabilita with a forfait account of
 ''' the Kenya project and its counter-account.
 ''' </summary>
-Public Class SvisteIssue56bTests
+Public Class SvisteNoteDiDebitoTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
