@@ -1,11 +1,11 @@
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 56 in the application of exchange rates (NuovaApplCambi), on the company of
+''' Slips in the application of exchange rates (NuovaApplCambi), on the company of
 ''' Contabilita with KES to the euro in February and March 2024 (InforEuro) and to the dollar in
 ''' June 2024 (UN), and USD beside the currencies.
 ''' </summary>
-Public Class SvisteIssue56cTests
+Public Class SvisteApplicazioneCambiTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
