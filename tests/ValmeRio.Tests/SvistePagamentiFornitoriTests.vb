@@ -2,10 +2,10 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 56 in the supplier payments: the list to prepare (PagamentiEmissione) and the
+''' Slips in the supplier payments: the list to prepare (PagamentiEmissione) and the
 ''' batch's supplier grid (PagamentiEmissione2, as PagamentiDistintaModifica opens it).
 ''' </summary>
-Public Class SvisteIssue56dTests
+Public Class SvistePagamentiFornitoriTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
