@@ -3,10 +3,10 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 56 in the issue of a payment batch (PagamentiEmissione2), on the company of
+''' Slips in the issue of a payment batch (PagamentiEmissione2), on the company of
 ''' Contabilita with a supplier and the two accounts a manual payment names.
 ''' </summary>
-Public Class SvisteIssue56eTests
+Public Class SvisteEmissioneDistintaTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
