@@ -2,10 +2,10 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 56 in the manual payments (PagamentiEmissione3), on the company of Contabilita
+''' Slips in the manual payments (PagamentiEmissione3), on the company of Contabilita
 ''' with its Roma bank (account 100) as a SEPA bank in euro.
 ''' </summary>
-Public Class SvisteIssue56fTests
+Public Class SvistePagamentiManualiTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
