@@ -3,10 +3,10 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 56 in the manual transfers' payment form (PagamentiEmissione4), on the company
+''' Slips in the manual transfers' payment form (PagamentiEmissione4), on the company
 ''' of Contabilita: the SEPA file of a batch and the load of a batch.
 ''' </summary>
-Public Class SvisteIssue56gTests
+Public Class SvisteBonificiManualiTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
