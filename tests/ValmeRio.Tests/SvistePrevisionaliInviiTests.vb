@@ -1,10 +1,10 @@
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 58 in the planned transfers of the forecast exports (PerExcel_Previsionali), on
+''' Slips in the planned transfers of the forecast exports (PerExcel_Previsionali), on
 ''' the company of Contabilita: project 10000002 reports in Euro (1001), KES is 1002.
 ''' </summary>
-Public Class SvisteIssue58aTests
+Public Class SvistePrevisionaliInviiTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
