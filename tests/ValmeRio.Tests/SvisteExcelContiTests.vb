@@ -1,10 +1,10 @@
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 58 in the ledger queries of Per_Excel_Conti, on the company of Contabilita with
+''' Slips in the ledger queries of Per_Excel_Conti, on the company of Contabilita with
 ''' entry 958 of 2039 on the accounts C.IV.1.1 (100) and D.07.1 (210).
 ''' </summary>
-Public Class SvisteIssue58eTests
+Public Class SvisteExcelContiTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
