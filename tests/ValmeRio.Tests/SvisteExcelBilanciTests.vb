@@ -1,10 +1,10 @@
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 58 in the balance exports of Per_excel, on the company of Contabilita with the
+''' Slips in the balance exports of Per_excel, on the company of Contabilita with the
 ''' staff group Personale (costs): subgroup Stipendi (Roma 100, Nairobi 200) and Contributi (INPS 50).
 ''' </summary>
-Public Class SvisteIssue58fTests
+Public Class SvisteExcelBilanciTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
