@@ -2,9 +2,9 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 58 in the Excel imports (Per_excel), on the company of Contabilita.
+''' Slips in the Excel imports (Per_excel), on the company of Contabilita.
 ''' </summary>
-Public Class SvisteIssue58gTests
+Public Class SvisteImportaExcelTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
