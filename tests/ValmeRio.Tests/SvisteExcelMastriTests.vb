@@ -1,11 +1,11 @@
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 58 in the ledger exports (Per_excel_mastri), on the company of Contabilita, the
+''' Slips in the ledger exports (Per_excel_mastri), on the company of Contabilita, the
 ''' branch project 10000002 and a payee's 100 booked in December 2034 and reported in January 2035
 ''' and its 40 of June 2034.
 ''' </summary>
-Public Class SvisteIssue58hTests
+Public Class SvisteExcelMastriTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
