@@ -2,10 +2,10 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 60 in the ledger screens: the ledgers to Excel (PreparaMastriBI), on a transfer
+''' Slips in the ledger screens: the ledgers to Excel (PreparaMastriBI), on a transfer
 ''' from Roma's bank to Nairobi's, and the statements (PreparaEstratticonti) saving their dates.
 ''' </summary>
-Public Class SvisteIssue60bTests
+Public Class SvisteMastriEstrattiContoTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
