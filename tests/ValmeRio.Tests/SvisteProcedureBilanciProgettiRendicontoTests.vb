@@ -2,10 +2,10 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 60 in the local balance loader (ProcedureBilanci, the table StampaBilLocale of
+''' Slips in the local balance loader (ProcedureBilanci, the table StampaBilLocale of
 ''' 2024) and in the last-statement form of the projects (ProgettiRendiconto).
 ''' </summary>
-Public Class SvisteIssue60cTests
+Public Class SvisteProcedureBilanciProgettiRendicontoTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
