@@ -2,10 +2,10 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 60 (d): a project renamed onto another project's name, and an income entry
+''' Slips: a project renamed onto another project's name, and an income entry
 ''' saved with a required field still unset.
 ''' </summary>
-Public Class SvisteIssue60dTests
+Public Class SvisteProgettiProventiPartnerTests
     Implements IClassFixture(Of Azienda), IDisposable
 
     Private ReadOnly Ditta As Azienda
