@@ -2,10 +2,10 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 60 in the contacts' search (Ric_anagrafica, from the contacts menu): a cell
+''' Slips in the contacts' search (Ric_anagrafica, from the contacts menu): a cell
 ''' edited in its grid is written to Contatti as typed.
 ''' </summary>
-Public Class SvisteIssue60eTests
+Public Class SvisteRicAnagraficaTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
