@@ -2,11 +2,11 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 60 in the journal-entry forms (S_Partita_doppia_Avere/Dare, their counterpart
+''' Slips in the journal-entry forms (S_Partita_doppia_Avere/Dare, their counterpart
 ''' forms S_Partitadoppia_A/D and the ledger's S_Partita_doppia_aa/dd), each opened as its caller
 ''' opens it (TreatForms.LoadForm by name).
 ''' </summary>
-Public Class SvisteIssue60fTests
+Public Class SvistePartitaDoppiaDataReportTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
