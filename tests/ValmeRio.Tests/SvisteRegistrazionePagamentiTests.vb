@@ -2,11 +2,11 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 60 in the payments register (ScadenziariRegistrazionePagamenti), opened as the
+''' Slips in the payments register (ScadenziariRegistrazionePagamenti), opened as the
 ''' Scadenziario menu opens it: the accounts a payment can be made from, and the journal entries
 ''' that the posting (Command1) writes for the selected instalments.
 ''' </summary>
-Public Class SvisteIssue60gTests
+Public Class SvisteRegistrazionePagamentiTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
