@@ -2,10 +2,10 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 60 in the Sitgen forms that give an account to a fixed row of
+''' Slips in the Sitgen forms that give an account to a fixed row of
 ''' TabellaContiUtiliTransfersHq: a row double-clicked, an account picked, Command8 saves.
 ''' </summary>
-Public Class SvisteIssue60hTests
+Public Class SvisteSitgenContiTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
