@@ -1,11 +1,11 @@
 Imports Xunit
 
 ''' <summary>
-''' Slip of issue 60 met beside StampaRicevuta.19: ReportProgetti, opened from the SAL form as
+''' Slip met beside StampaRicevuta.19: ReportProgetti, opened from the SAL form as
 ''' ReportProgettiTests opens it, sized the report dates for 13 periods while the budget views
 ''' take 18.
 ''' </summary>
-Public Class SvisteIssue60iTests
+Public Class SvisteReportProgettiStampaBudgetTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
