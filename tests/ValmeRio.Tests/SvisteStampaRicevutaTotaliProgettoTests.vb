@@ -1,11 +1,11 @@
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 62 in the project totals of StampaRicevuta: the month's spending of an account
+''' Slips in the project totals of StampaRicevuta: the month's spending of an account
 ''' paid from the counterpart income (StampaRicevuta.20) and a month's contributions, which leave
 ''' out the year-end closing entries (StampaRicevuta.9).
 ''' </summary>
-Public Class SvisteIssue62aTests
+Public Class SvisteStampaRicevutaTotaliProgettoTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
