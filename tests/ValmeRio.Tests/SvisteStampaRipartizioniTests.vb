@@ -1,10 +1,10 @@
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 62 in the prints of the splits and of the currency ledger: the summary of the
+''' Slips in the prints of the splits and of the currency ledger: the summary of the
 ''' splits (StampaRipartizioni, as RipartizioneSpese opens it).
 ''' </summary>
-Public Class SvisteIssue62bTests
+Public Class SvisteStampaRipartizioniTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
