@@ -1,9 +1,9 @@
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 62 in the balance and project-analysis builders of StampeBilanci1_14.
+''' Slips in the balance and project-analysis builders of StampeBilanci1_14.
 ''' </summary>
-Public Class SvisteIssue62cTests
+Public Class SvisteStampeBilanciTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
