@@ -3,10 +3,10 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 62 (d): the payroll rules of a branch's country, and the bank statement import
+''' Slips: the payroll rules of a branch's country, and the bank statement import
 ''' (ImportaBancheRH) of a CBI RH list.
 ''' </summary>
-Public Class SvisteIssue62dTests
+Public Class SvisteStrutturaBustaPagaImportaBancheRHTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
