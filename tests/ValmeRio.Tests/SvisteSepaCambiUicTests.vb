@@ -4,11 +4,11 @@ Imports System.Xml
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 62 in the SEPA credit-transfer file of a payment batch (Tr_PagamentoItalia, as
+''' Slips in the SEPA credit-transfer file of a payment batch (Tr_PagamentoItalia, as
 ''' PagamentiEmissione2 writes it) and in the headers of the UIC rates' query (CambiUICInterroga),
 ''' on the company of Contabilita with a company record and a supplier.
 ''' </summary>
-Public Class SvisteIssue62eTests
+Public Class SvisteSepaCambiUicTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
