@@ -2,10 +2,10 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 62 in the head office's donor income form (TransferhqIncassoDonor) and its
+''' Slips in the head office's donor income form (TransferhqIncassoDonor) and its
 ''' correction form (TransferhqIncassoDonorCor), each opened as its hub or the ledgers open it.
 ''' </summary>
-Public Class SvisteIssue62fTests
+Public Class SvisteTransferhqIncassoDonorTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
