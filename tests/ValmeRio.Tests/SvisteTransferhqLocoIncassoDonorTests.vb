@@ -2,11 +2,11 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 62 in the receipt from a local donor (TransferhqLocoIncassoDonor) and its
+''' Slips in the receipt from a local donor (TransferhqLocoIncassoDonor) and its
 ''' correction (TransferhqLocoIncassoDonorCorr), opened as their hubs open them and saved with
 ''' Command1.
 ''' </summary>
-Public Class SvisteIssue62gTests
+Public Class SvisteTransferhqLocoIncassoDonorTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
