@@ -2,10 +2,10 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 62 in the transfer forms TransferhqToHq (funds back to head office) and
+''' Slips in the transfer forms TransferhqToHq (funds back to head office) and
 ''' Transferhq_IE (funds back from the field): amounts typed out of the expected order.
 ''' </summary>
-Public Class SvisteIssue62hTests
+Public Class SvisteTransferhqImportiVuotiTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
