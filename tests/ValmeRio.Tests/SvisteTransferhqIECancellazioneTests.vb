@@ -2,9 +2,9 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 64 in Transferhq_IE (funds back from the field).
+''' Slips in Transferhq_IE (funds back from the field).
 ''' </summary>
-Public Class SvisteIssue64aTests
+Public Class SvisteTransferhqIECancellazioneTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
