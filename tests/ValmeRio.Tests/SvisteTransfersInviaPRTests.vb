@@ -1,10 +1,10 @@
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 64 in the transfer forms sent between offices (TransfersInviaPR), on the
+''' Slips in the transfer forms sent between offices (TransfersInviaPR), on the
 ''' company of Contabilita.
 ''' </summary>
-Public Class SvisteIssue64bTests
+Public Class SvisteTransfersInviaPRTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
