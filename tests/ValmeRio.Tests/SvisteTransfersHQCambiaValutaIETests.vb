@@ -2,11 +2,11 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 64 in the currency change from head office to a project
+''' Slips in the currency change from head office to a project
 ''' (TransfersHQCambiaValutaIE), on the company of Contabilita: Roma's bank gives euro, Nairobi's
 ''' bank takes shillings.
 ''' </summary>
-Public Class SvisteIssue64cTests
+Public Class SvisteTransfersHQCambiaValutaIETests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
