@@ -2,10 +2,10 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 64 in the correction of a currency change from head office to a project
+''' Slips in the correction of a currency change from head office to a project
 ''' (TransfersHQCambiaValutaIECorr), opened as the ledgers open it and saved with Command1.
 ''' </summary>
-Public Class SvisteIssue64dTests
+Public Class SvisteTransfersHQCambiaValutaIECorrTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
