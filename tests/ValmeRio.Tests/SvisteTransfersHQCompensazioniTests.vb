@@ -2,11 +2,11 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 64 in the compensation between two offices (TransfersHQCompensazioni): the
+''' Slips in the compensation between two offices (TransfersHQCompensazioni): the
 ''' incoming posting with the bank charges left empty (.13) and the transfer rate when the net
 ''' amount is left empty (.12).
 ''' </summary>
-Public Class SvisteIssue64eTests
+Public Class SvisteTransfersHQCompensazioniTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
