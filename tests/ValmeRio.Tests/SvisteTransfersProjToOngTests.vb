@@ -2,10 +2,10 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 64 in the form that gives a project's funds back to the NGO (TransfersProjToOng),
+''' Slips in the form that gives a project's funds back to the NGO (TransfersProjToOng),
 ''' opened as its hub opens it.
 ''' </summary>
-Public Class SvisteIssue64fTests
+Public Class SvisteTransfersProjToOngTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
