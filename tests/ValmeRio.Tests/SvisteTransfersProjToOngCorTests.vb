@@ -2,10 +2,10 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 64 in the correction of a project's return to the NGO (TransfersProjToOngCor),
+''' Slips in the correction of a project's return to the NGO (TransfersProjToOngCor),
 ''' opened as the ledgers open it and saved with Command1.
 ''' </summary>
-Public Class SvisteIssue64gTests
+Public Class SvisteTransfersProjToOngCorTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
