@@ -1,10 +1,10 @@
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 64 in the forecast updates (UpdatePrevisionali), on the company of Contabilita
+''' Slips in the forecast updates (UpdatePrevisionali), on the company of Contabilita
 ''' with the NGO project 10000001 and the branch project 10000002.
 ''' </summary>
-Public Class SvisteIssue64hTests
+Public Class SvisteUpdatePrevisionaliTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
