@@ -1,9 +1,9 @@
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 66 in FunzioniBudget: a project's report dates and its accounting end date.
+''' Slips in FunzioniBudget: a project's report dates and its accounting end date.
 ''' </summary>
-Public Class SvisteIssue66aTests
+Public Class SvisteFunzioniBudgetDateProgettoTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
