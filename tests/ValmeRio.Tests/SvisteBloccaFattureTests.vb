@@ -2,9 +2,9 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 66 in frmBloccaFatture (locking the invoices of a contact).
+''' Slips in frmBloccaFatture (locking the invoices of a contact).
 ''' </summary>
-Public Class SvisteIssue66bTests
+Public Class SvisteBloccaFattureTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
