@@ -2,9 +2,9 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 66 in Transferhq_IE (funds back from the field).
+''' Slips in Transferhq_IE (funds back from the field).
 ''' </summary>
-Public Class SvisteIssue66cTests
+Public Class SvisteTransferhqIEDifferenzaCambiTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
