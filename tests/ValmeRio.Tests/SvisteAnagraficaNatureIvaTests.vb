@@ -2,10 +2,10 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 68 in the contact form (Anagrafica), the restore of saved contacts
+''' Slips in the contact form (Anagrafica), the restore of saved contacts
 ''' (AnagraficaRipristina) and the e-invoicing VAT natures (AgenziaDelleEntrateDati).
 ''' </summary>
-Public Class SvisteIssue68hTests
+Public Class SvisteAnagraficaNatureIvaTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
