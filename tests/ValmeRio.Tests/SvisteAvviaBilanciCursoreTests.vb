@@ -2,9 +2,9 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 70 in the balance launcher (Avvia_Bilanci).
+''' Slips in the balance launcher (Avvia_Bilanci).
 ''' </summary>
-Public Class SvisteIssue70aTests
+Public Class SvisteAvviaBilanciCursoreTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
