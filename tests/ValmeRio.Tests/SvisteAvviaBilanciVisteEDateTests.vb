@@ -2,10 +2,10 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 70 in the balances of Avvia_Bilanci: the trial balance's view, the project
+''' Slips in the balances of Avvia_Bilanci: the trial balance's view, the project
 ''' balance of one office and the start date's Enter key.
 ''' </summary>
-Public Class SvisteIssue70bTests
+Public Class SvisteAvviaBilanciVisteEDateTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
