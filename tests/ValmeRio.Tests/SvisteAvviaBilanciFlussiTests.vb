@@ -1,10 +1,10 @@
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 70 (c) in the balances form (Avvia_Bilanci): the branch balance's view, the
+''' Slips in the balances form (Avvia_Bilanci): the branch balance's view, the
 ''' flows by donor and the summary of the flows in euro.
 ''' </summary>
-Public Class SvisteIssue70cTests
+Public Class SvisteAvviaBilanciFlussiTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
