@@ -2,11 +2,11 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 70 in the trial balances (Avvia_Bilanci): the headings of the project trial
+''' Slips in the trial balances (Avvia_Bilanci): the headings of the project trial
 ''' balance and the subtotals of the expense detail in euro; and in the HQ payslip (BustePagaHQ): a
 ''' reference typed on a line.
 ''' </summary>
-Public Class SvisteIssue70dTests
+Public Class SvisteAvviaBilanciEBustePagaHQTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
