@@ -2,10 +2,10 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 70 in the currency menu (Avvio_Cambi): the import of the Banca d'Italia rates
+''' Slips in the currency menu (Avvio_Cambi): the import of the Banca d'Italia rates
 ''' and the check of the direct rates.
 ''' </summary>
-Public Class SvisteIssue70eTests
+Public Class SvisteAvvioCambiTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
