@@ -2,10 +2,10 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 70 in the accounting menu's list of payslips to pay (Avvio_contabilita, Command1)
+''' Slips in the accounting menu's list of payslips to pay (Avvio_contabilita, Command1)
 ''' and in the merge of contacts (Anagrafica_unisci_14).
 ''' </summary>
-Public Class SvisteIssue70fTests
+Public Class SvistePagamentoBusteEUnioneContattiTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
