@@ -2,10 +2,10 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 70 in the payslip print by project (Avvio_stampe), the Italian labels of the
+''' Slips in the payslip print by project (Avvio_stampe), the Italian labels of the
 ''' chart of accounts (Avvio_utilities) and the bank details of the accounts (Banche).
 ''' </summary>
-Public Class SvisteIssue70gTests
+Public Class SvisteStampaBusteEtichetteBancheTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
