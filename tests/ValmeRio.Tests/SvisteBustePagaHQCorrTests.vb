@@ -2,11 +2,11 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 70 in the correction of a head-office payslip (BustePagaHQCorr): deleting one
+''' Slips in the correction of a head-office payslip (BustePagaHQCorr): deleting one
 ''' of its charges lines (BustePagaHQCorr.7) and clearing the quantity of a line
 ''' (BustePagaHQCorr.3).
 ''' </summary>
-Public Class SvisteIssue70hTests
+Public Class SvisteBustePagaHQCorrTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
