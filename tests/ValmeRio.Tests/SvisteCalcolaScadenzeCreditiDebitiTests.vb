@@ -1,10 +1,10 @@
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 72 in the schedules of the customers' credits and the suppliers' debts
+''' Slips in the schedules of the customers' credits and the suppliers' debts
 ''' (CalcolaScadenze), rebuilt for one contact as the schedule screens rebuild them.
 ''' </summary>
-Public Class SvisteIssue72bTests
+Public Class SvisteCalcolaScadenzeCreditiDebitiTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
