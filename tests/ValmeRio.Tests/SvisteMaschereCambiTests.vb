@@ -2,10 +2,10 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 72 in the exchange-rate forms: the import of the InforEuro sheet, the direct
+''' Slips in the exchange-rate forms: the import of the InforEuro sheet, the direct
 ''' rates by project and the application of the rates to a project's report.
 ''' </summary>
-Public Class SvisteIssue72cTests
+Public Class SvisteMaschereCambiTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
