@@ -2,10 +2,10 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 72 in the currency forms: the Banca d'Italia rates (Cambi_ApplicaUic) and the
+''' Slips in the currency forms: the Banca d'Italia rates (Cambi_ApplicaUic) and the
 ''' average InforEuro rates (Cambi_ApplicaMediaInforEuro) applied to a project.
 ''' </summary>
-Public Class SvisteIssue72dTests
+Public Class SvisteCambiApplicaUicInforEuroTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
