@@ -2,10 +2,10 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 72 in the asset correction (CespitiCorrezione) and the year-end closing
+''' Slips in the asset correction (CespitiCorrezione) and the year-end closing
 ''' (ChiusurPerFineEs).
 ''' </summary>
-Public Class SvisteIssue72fTests
+Public Class SvisteCespitiCorrezioneEArrotondamentiTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
