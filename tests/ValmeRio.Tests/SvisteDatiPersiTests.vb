@@ -2,10 +2,10 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 72 that lost or misplaced data: the purchase-procedure rules' delete, the
+''' Slips that lost or misplaced data: the purchase-procedure rules' delete, the
 ''' year-end closing's rounding differences and the correction of a posting without a project.
 ''' </summary>
-Public Class SvisteIssue72gTests
+Public Class SvisteDatiPersiTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
