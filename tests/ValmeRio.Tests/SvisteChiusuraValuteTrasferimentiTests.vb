@@ -2,9 +2,9 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 72 in the year-end closing (ChiusurPerFineEs).
+''' Slips in the year-end closing (ChiusurPerFineEs).
 ''' </summary>
-Public Class SvisteIssue72hTests
+Public Class SvisteChiusuraValuteTrasferimentiTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
