@@ -2,11 +2,11 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 74 in the year-end closing (ChiusurPerFineEs): the closing of the ticked rows
+''' Slips in the year-end closing (ChiusurPerFineEs): the closing of the ticked rows
 ''' of the accounts' closing page (CCG) leaves the work table empty, and the exchange-difference
 ''' funds' page counts the credits of the C.II.5.I groups.
 ''' </summary>
-Public Class SvisteIssue74aTests
+Public Class SvisteChiusuraContiFondiCambioTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
