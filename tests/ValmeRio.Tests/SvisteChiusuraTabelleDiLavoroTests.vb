@@ -3,12 +3,12 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 74 in the year-end closing (ChiusurPerFineEs): the project credits' work table
+''' Slips in the year-end closing (ChiusurPerFineEs): the project credits' work table
 ''' (CaricaChiusureCPr_Cr), whose rows per office each summed every office, the NGO costs' work
 ''' table (CaricaChiusureCaONG), which left out a cost account with no euro balance, and the
 ''' project report's view (StampaBilancioProgettoValutaReport), which merged equal rows.
 ''' </summary>
-Public Class SvisteIssue74bTests
+Public Class SvisteChiusuraTabelleDiLavoroTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
