@@ -2,11 +2,11 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 74 in the year-end closing (ChiusurPerFineEs): the euro of a currency residue
+''' Slips in the year-end closing (ChiusurPerFineEs): the euro of a currency residue
 ''' zeroed on the roundings' page when the month's rate is empty, and the donor share and economic
 ''' balance of a project's row on the Evdarex closing page.
 ''' </summary>
-Public Class SvisteIssue74cTests
+Public Class SvisteChiusuraArrotondamentiEvdarexTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
