@@ -2,11 +2,11 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 74 in the year-end closings: the charges-to-NGO entries of ChiusurPerFineEs
+''' Slips in the year-end closings: the charges-to-NGO entries of ChiusurPerFineEs
 ''' (RegistraCaOng), and the balance that ChiusuraBilancio stores (Button15) and its definitive
 ''' closing (Button17).
 ''' </summary>
-Public Class SvisteIssue74dTests
+Public Class SvisteChiusuraOneriOngEBilancioTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
