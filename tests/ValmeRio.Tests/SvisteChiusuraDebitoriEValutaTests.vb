@@ -3,12 +3,12 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 74 in the automatic closing of the debtors (ChiusuraDebitoriCAuto, opened by the
+''' Slips in the automatic closing of the debtors (ChiusuraDebitoriCAuto, opened by the
 ''' accounting menu's Button18): the group of the receiving line that its closing posts; and in the
 ''' closing of a project's balances into another currency (ChiusuraPAtrimonialiACurr): a mistyped
 ''' registration date.
 ''' </summary>
-Public Class SvisteIssue74eTests
+Public Class SvisteChiusuraDebitoriEValutaTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
