@@ -2,13 +2,13 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 74 in the closing of the balance-sheet accounts (ChiusuraPatrimoniali): the
+''' Slips in the closing of the balance-sheet accounts (ChiusuraPatrimoniali): the
 ''' totals of an account with nothing on the NGO and a closing (Command10) run with no
 ''' registration date.
 ''' The account, a cash account, holds 500 on the Nairobi project and 300 on a second project of
 ''' Nairobi, and nothing on the NGO.
 ''' </summary>
-Public Class SvisteIssue74fTests
+Public Class SvisteChiusuraPatrimonialiTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
