@@ -3,13 +3,13 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 74 in the closings of balances: the closing of a contact's balances between
+''' Slips in the closings of balances: the closing of a contact's balances between
 ''' projects (ChiusuraPatrimonialiC), whose grid hid the project's title and whose check of the
 ''' registration date took a project left over from elsewhere instead of each ticked balance's
 ''' own project, and the closing of the exchange differences (ChiusuraDiffCambi), whose load
 ''' took the postings without a contact of any date and account.
 ''' </summary>
-Public Class SvisteIssue74gTests
+Public Class SvisteChiusuraPatrimonialiCDiffCambiTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
