@@ -32,7 +32,7 @@ Public Class SvisteChiusuraContiFondiCambioTests
         Dim g = CType(Controllo(f, "DataGridCCG"), DataGridView)
         g.CurrentCell = g.Rows.Cast(Of DataGridViewRow).Single(Function(r) CInt(r.Cells("IDConto").Value) = 110 AndAlso CInt(r.Cells("IdValuta").Value) = 1001).Cells("Sel")
         Azienda.Evento(g, "OnCellMouseClick", New DataGridViewCellMouseEventArgs(g.CurrentCell.ColumnIndex, g.CurrentCell.RowIndex, 0, 0, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)))
-        Azienda.Evento(CType(Controllo(f, "DCBLineCCG"), ComboBox), "OnKeyUp", New KeyEventArgs(Keys.F8))
+        Azienda.Evento(Controllo(f, "DCBLineCCG"), "OnKeyUp", New KeyEventArgs(Keys.F8))
         Scegli(f, "DCBLineCCG", 740)
         Controllo(f, "DescrizioneCCG").Text = "Chiusura conti"
         Controllo(f, "DataTransazione").Text = "31/12/2024"
