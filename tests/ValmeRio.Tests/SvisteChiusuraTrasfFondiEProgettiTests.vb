@@ -2,12 +2,12 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 74 in the closings: the list of ChiusuraTrasfFondi, which left out a project
+''' Slips in the closings: the list of ChiusuraTrasfFondi, which left out a project
 ''' with funds received and none sent and zeroed its totals when the ticks were cleared, and the
 ''' posting of ChiusuraProgettiiBilancio, which threw on a closing date that is not a date and left
 ''' the form disabled.
 ''' </summary>
-Public Class SvisteIssue74hTests
+Public Class SvisteChiusuraTrasfFondiEProgettiTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
