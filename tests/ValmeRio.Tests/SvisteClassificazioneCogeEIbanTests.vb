@@ -2,12 +2,12 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 76 in the chart of accounts and the banks: the account that the update of the
+''' Slips in the chart of accounts and the banks: the account that the update of the
 ''' classification (Classificazione_coge, Command13) makes for a group with none took its number
 ''' from the blank new row, and the account part of a Brazilian, Lithuanian or Mauritanian IBAN was
 ''' sliced at the wrong place.
 ''' </summary>
-Public Class SvisteIssue76aTests
+Public Class SvisteClassificazioneCogeEIbanTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
