@@ -2,10 +2,10 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 76 in deleting a journal entry (CancellaPn) and in the payslips' payments
+''' Slips in deleting a journal entry (CancellaPn) and in the payslips' payments
 ''' correction list (CorrezioneBustePagaPagamenti).
 ''' </summary>
-Public Class SvisteIssue76bTests
+Public Class SvisteCancellaPnEPagamentiBusteTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
