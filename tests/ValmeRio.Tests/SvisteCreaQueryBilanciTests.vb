@@ -1,10 +1,10 @@
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 76 in the schema's views: the views of the balance sheet's sides (CreaQueryBilanci)
+''' Slips in the schema's views: the views of the balance sheet's sides (CreaQueryBilanci)
 ''' give BilancioMix the groups that are neither headquarters' (BilancioHQ) nor local (BilancioLoco).
 ''' </summary>
-Public Class SvisteIssue76cTests
+Public Class SvisteCreaQueryBilanciTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
