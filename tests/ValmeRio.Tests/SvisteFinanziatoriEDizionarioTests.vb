@@ -2,11 +2,11 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 76 in the donors' register (E_finanziatori) and the French load of the
+''' Slips in the donors' register (E_finanziatori) and the French load of the
 ''' dictionary (Dialog): a new donor saved after one was picked for deletion took its row, and
 ''' the French load deleted every copy of a duplicated dictionary entry.
 ''' </summary>
-Public Class SvisteIssue76dTests
+Public Class SvisteFinanziatoriEDizionarioTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
