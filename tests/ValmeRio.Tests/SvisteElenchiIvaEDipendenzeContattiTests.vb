@@ -2,11 +2,11 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 76 in the VAT lists (ElenchiIva) and in the contacts' branch links
+''' Slips in the VAT lists (ElenchiIva) and in the contacts' branch links
 ''' (Elenco_DipendenzeContatti): the VAT journal's view NewLggIva that the login and the register
 ''' prints rebuild, and the delete of a contact's link after a row is picked.
 ''' </summary>
-Public Class SvisteIssue76eTests
+Public Class SvisteElenchiIvaEDipendenzeContattiTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
