@@ -2,10 +2,10 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 76 in the customers' statement (Scegli_Fatture, EstrattiContiBis): the view the
+''' Slips in the customers' statement (Scegli_Fatture, EstrattiContiBis): the view the
 ''' statement reads was built only once, and kept the period of its first run.
 ''' </summary>
-Public Class SvisteIssue76fTests
+Public Class SvisteEstrattoContoClientiTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
