@@ -1,10 +1,10 @@
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 76 (g) in the company data (FrmDatiAzienda): a save refused for a missing town
+''' Slips in the company data (FrmDatiAzienda): a save refused for a missing town
 ''' closed the form all the same.
 ''' </summary>
-Public Class SvisteIssue76gTests
+Public Class SvisteDatiAziendaTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
