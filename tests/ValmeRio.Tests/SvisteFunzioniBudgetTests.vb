@@ -2,11 +2,11 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 76 in the budget functions (FunzioniBudget): the AICS reserve count writes to
+''' Slips in the budget functions (FunzioniBudget): the AICS reserve count writes to
 ''' every project and clears the direct-cost flag of other projects' accounts, and the purchase
 ''' procedure look-up ignores the procedure type.
 ''' </summary>
-Public Class SvisteIssue76hTests
+Public Class SvisteFunzioniBudgetTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
