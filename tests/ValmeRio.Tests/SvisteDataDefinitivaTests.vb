@@ -1,11 +1,11 @@
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 78 in the checks of the closing dates: for a user without the right to post in a
+''' Slips in the checks of the closing dates: for a user without the right to post in a
 ''' closed fiscal year, DataDefinitivaProgetto set False for a date inside the project's closed year
 ''' and then overwrote it with True, so the locked period took new entries.
 ''' </summary>
-Public Class SvisteIssue78aTests
+Public Class SvisteDataDefinitivaTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
