@@ -1,11 +1,11 @@
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 78 in the shared reading functions (Funzioni_base, Funzioni_leggi_conto_fornitori):
+''' Slips in the shared reading functions (Funzioni_base, Funzioni_leggi_conto_fornitori):
 ''' the supplier name that the payment jobs put in a description, the compensation account of the
 ''' transfers' settings, and the zero-padding of a number longer than its width.
 ''' </summary>
-Public Class SvisteIssue78bTests
+Public Class SvisteFunzioniBaseELeggiContoTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
