@@ -1,12 +1,12 @@
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 78 in the exchange differences by the exchange office's rates (Applica_UICDifC)
+''' Slips in the exchange differences by the exchange office's rates (Applica_UICDifC)
 ''' and the agency balance's view (StampaBilancioPdCAgenzia): every year of a currency took the
 ''' last year's rate, and with an area chosen an account listed under two areas was summed twice.
-''' The purchases form's slips of issue 78 are tested in RipartTests.
+''' The purchases form's slips are tested in RipartTests.
 ''' </summary>
-Public Class SvisteIssue78cTests
+Public Class SvisteCambiUicEBilancioAgenziaTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
