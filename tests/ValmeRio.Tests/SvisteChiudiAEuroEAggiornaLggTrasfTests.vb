@@ -2,12 +2,12 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 78 in the closings' postings (GestioneBilanci): the move of a currency balance
+''' Slips in the closings' postings (GestioneBilanci): the move of a currency balance
 ''' to euro (ChiudiAEuro) left the currency debit off the first transaction's source line, and the
 ''' transfer accounts' opening (Aggiorna_Lgg_Trasf) gave the second pair the first pair's currency
 ''' amount when the second account has none.
 ''' </summary>
-Public Class SvisteIssue78dTests
+Public Class SvisteChiudiAEuroEAggiornaLggTrasfTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
