@@ -2,12 +2,12 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 78 in the local payslips: the correction did not take back a payment whose
+''' Slips in the local payslips: the correction did not take back a payment whose
 ''' amount was cleared, an advance without a payment was not posted, and the payment of local
 ''' charges (GestioneBustePagaLocoPagOneriLocali) asked for a misspelled column, so its list of
 ''' banks stayed empty.
 ''' </summary>
-Public Class SvisteIssue78eTests
+Public Class SvisteBustePagaLocoTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
