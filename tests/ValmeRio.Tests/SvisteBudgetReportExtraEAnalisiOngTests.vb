@@ -2,11 +2,11 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 78 in the budget report of the extra ledger (Gestione_BudgetReportAndSALExtra)
+''' Slips in the budget report of the extra ledger (Gestione_BudgetReportAndSALExtra)
 ''' and the NGO cost analysis (Gestione_AnalisiONG): F6 on the other-debts box converted an empty
 ''' start date, and entering the end date again overwrote the date typed there with 31 December.
 ''' </summary>
-Public Class SvisteIssue78fTests
+Public Class SvisteBudgetReportExtraEAnalisiOngTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
