@@ -2,12 +2,12 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 78 in the budget management of a project (Gestione_budget, opened by the budget
+''' Slips in the budget management of a project (Gestione_budget, opened by the budget
 ''' menu's ComBudget1, and its balances window GestioneBudgetVisualizzaSaldi): the balances of a
 ''' revision had an extra parenthesis in their query, and closing the budget saved its summary row
 ''' without the project.
 ''' </summary>
-Public Class SvisteIssue78gTests
+Public Class SvisteGestioneBudgetTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
