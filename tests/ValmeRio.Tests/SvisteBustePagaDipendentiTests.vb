@@ -2,11 +2,11 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' A slip of issue 78 in the payslip form (Gestionebustepagadipendenti_14): its INPS base box threw
-''' when entered before the gross pay. The yearly plan's slips of issue 78 are tested in
+''' A slip in the payslip form (Gestionebustepagadipendenti_14): its INPS base box threw
+''' when entered before the gross pay. The yearly plan's slips are tested in
 ''' BudgetTests.
 ''' </summary>
-Public Class SvisteIssue78hTests
+Public Class SvisteBustePagaDipendentiTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
