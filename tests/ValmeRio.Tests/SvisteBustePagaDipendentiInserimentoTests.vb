@@ -2,10 +2,10 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 80 in the head office's payslip entry (Gestionebustepagadipendentiinserimento_14,
+''' Slips in the head office's payslip entry (Gestionebustepagadipendentiinserimento_14,
 ''' opened by the journal's Command59): a share typed as text stopped the form with an error.
 ''' </summary>
-Public Class SvisteIssue80aTests
+Public Class SvisteBustePagaDipendentiInserimentoTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
