@@ -1,12 +1,12 @@
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 80 in the balancing of the exchange-rate jobs (GestionecambiProgetto): the
+''' Slips in the balancing of the exchange-rate jobs (GestionecambiProgetto): the
 ''' report-column balance (ControllaQuadratura) and the euro rounding (ControllaArrotondamento) on
 ''' the ledger that NomeContabilità names, as the budget report of the extra ledger sets it; and the
 ''' euro-to-report copy of the NGO analysis (ControllaArrotondamentoSoloDare_Avere).
 ''' </summary>
-Public Class SvisteIssue80bTests
+Public Class SvisteQuadratureCambiProgettoTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
