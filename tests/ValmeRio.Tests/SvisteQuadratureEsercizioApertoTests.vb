@@ -1,12 +1,12 @@
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 80 in the rounding and report balancing that CambiApplicaEsercizioAperto runs
+''' Slips in the rounding and report balancing that CambiApplicaEsercizioAperto runs
 ''' after converting the open year (ControllaArrotondamentoTuttiFast, ControllaQuadraturaTuttoFast):
 ''' the report cascade changed report-locked lines, and the euro cascade's withdrawal side worked
 ''' on partitadoppia whatever ledger was chosen.
 ''' </summary>
-Public Class SvisteIssue80cTests
+Public Class SvisteQuadratureEsercizioApertoTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
