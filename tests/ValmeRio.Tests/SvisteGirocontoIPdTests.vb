@@ -2,10 +2,10 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 80 in the journal-entry form I_PD: the account diversion's euro box (tab 9)
+''' Slips in the journal-entry form I_PD: the account diversion's euro box (tab 9)
 ''' converted a currency amount that is no number when it got the focus.
 ''' </summary>
-Public Class SvisteIssue80eTests
+Public Class SvisteGirocontoIPdTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
