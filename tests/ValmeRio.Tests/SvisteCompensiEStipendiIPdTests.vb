@@ -2,12 +2,12 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 80 in the journal form I_PD: the payment of a contractor's fee
+''' Slips in the journal form I_PD: the payment of a contractor's fee
 ''' (RARegistraPagamento, which RACommand2 calls after the entry when a payment date is given) and
 ''' the salary entry (RALGG_Salvataggio, the salary tab's save), called as those buttons call them
 ''' once their checks have passed, with the form's boxes filled as a user fills them.
 ''' </summary>
-Public Class SvisteIssue80hTests
+Public Class SvisteCompensiEStipendiIPdTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
