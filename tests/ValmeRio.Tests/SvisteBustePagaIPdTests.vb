@@ -2,11 +2,11 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 82 in the journal form I_PD's payslips: the local payslip (BPLRegistra, its
+''' Slips in the journal form I_PD's payslips: the local payslip (BPLRegistra, its
 ''' save button's call) and the payslip with INPS and INAIL (BPRegistra), called as those buttons
 ''' call them, with the form's boxes filled as a user fills them.
 ''' </summary>
-Public Class SvisteIssue82aTests
+Public Class SvisteBustePagaIPdTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
