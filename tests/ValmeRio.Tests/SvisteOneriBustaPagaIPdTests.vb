@@ -2,11 +2,11 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 82 in the journal form I_PD: the salary entry (BPRegistra, which the salary
+''' Slips in the journal form I_PD: the salary entry (BPRegistra, which the salary
 ''' tab's save calls after BTRidimensiona has loaded the pay-slip lines) split the employer's
 ''' charges over the lines' projects.
 ''' </summary>
-Public Class SvisteIssue82bTests
+Public Class SvisteOneriBustaPagaIPdTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
