@@ -2,10 +2,10 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 82 in the funds entry form (I_PD_Fondi, opened by I_PD's Button1): the credit
+''' Slips in the funds entry form (I_PD_Fondi, opened by I_PD's Button1): the credit
 ''' line of a donor contract kept no contact.
 ''' </summary>
-Public Class SvisteIssue82cTests
+Public Class SvisteIPdFondiTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
