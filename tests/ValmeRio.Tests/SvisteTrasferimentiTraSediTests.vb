@@ -2,10 +2,10 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 82 (f) in the transfers between offices: the ID that a saved transfer takes in
+''' Slips in the transfers between offices: the ID that a saved transfer takes in
 ''' Transfershq (office * 10000000 + autonumber), on the company of Contabilita.
 ''' </summary>
-Public Class SvisteIssue82fTests
+Public Class SvisteTrasferimentiTraSediTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
