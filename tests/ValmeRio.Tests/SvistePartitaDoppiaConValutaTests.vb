@@ -2,11 +2,11 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 82 in the journal entry in currency (I_partita_doppia_ConValuta, Book-Keeping >
+''' Slips in the journal entry in currency (I_partita_doppia_ConValuta, Book-Keeping >
 ''' Enter Book-Keeping): a contact with no badge listed with a blank name, and the grid's edits of a
 ''' line's quantity and reserve number.
 ''' </summary>
-Public Class SvisteIssue82gTests
+Public Class SvistePartitaDoppiaConValutaTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
