@@ -2,10 +2,10 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips of issue 82 (h) in the imports: the AICS import's reserves box stopped on a text, and the
+''' Slips in the imports: the AICS import's reserves box stopped on a text, and the
 ''' ledger import from Excel (ImportaDaFileXlsPD) left a date of the closed period as it was.
 ''' </summary>
-Public Class SvisteIssue82hTests
+Public Class SvisteImportAicsEImportaDaFileXlsTests
     Inherits Contabilita
     Implements IClassFixture(Of Azienda)
 
