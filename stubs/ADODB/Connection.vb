@@ -102,8 +102,7 @@ Public Class Connection
     ''' otherwise a closed one, with the rows touched in RecordsAffected.</summary>
     Public Function Execute(CommandText As String, Optional ByRef RecordsAffected As Object = Nothing, Optional Options As Integer = -1) As Recordset
         Dim rs As New Recordset
-        Dim n = rs.Load(Me, CommandText, Nothing, Nothing, CommandTimeout)
-        RecordsAffected = n
+        RecordsAffected = rs.Load(Me, CommandText, Nothing, Nothing, CommandTimeout)
         Return rs
     End Function
 
