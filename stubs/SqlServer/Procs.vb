@@ -326,7 +326,7 @@ Partial Public Class Session
         Dim content = IO.File.ReadAllText(file, System.Text.Encoding.Default)
         If rowTerm = vbLf Then content = content.Replace(vbCrLf, vbLf)
         Dim rows = content.Split({rowTerm}, StringSplitOptions.None).Skip(firstRow - 1).Where(Function(l) l <> "").
-            Select(Function(l) l.Split({field}, StringSplitOptions.None).Select(Function(v) CObj(If(v = "", DBNull.Value, CObj(v)))).ToArray()).ToList()
+            Select(Function(l) l.Split({field}, StringSplitOptions.None).Select(Function(v) If(v = "", DBNull.Value, CObj(v))).ToArray()).ToList()
         InsertRows(table, rows)
         SendCount(rows.Count)
     End Sub
