@@ -792,7 +792,7 @@ Namespace Global.Microsoft.Office.Interop.Excel
                 Return If(Owner.FirstStyle.Font.Underline = XLFontUnderlineValues.None, XlUnderlineStyle.xlUnderlineStyleNone, XlUnderlineStyle.xlUnderlineStyleSingle)
             End Get
             Set(value As Object)
-                Dim style = If(TypeOf value Is Boolean, If(CBool(value), 2, -4142), CInt(value))
+                Dim style = If(TypeOf value Is Boolean, If(CBool(value), XlUnderlineStyle.xlUnderlineStyleSingle, XlUnderlineStyle.xlUnderlineStyleNone), CInt(value))
                 Owner.Style().Font.Underline = If(style = XlUnderlineStyle.xlUnderlineStyleNone, XLFontUnderlineValues.None, XLFontUnderlineValues.Single)
             End Set
         End Property
