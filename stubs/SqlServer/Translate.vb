@@ -189,8 +189,7 @@ Partial Public Class Session
                 ' SELECT x ... FOR XML PATH('') joins the rows' text.
                 Dim body = Lexer.Join(FlattenUnits(AdditiveChains(units, atom))) & If(limit IsNot Nothing, " LIMIT " & limit, "")
                 Dim sel = body.IndexOf("SELECT ", StringComparison.OrdinalIgnoreCase)
-                Dim r As New List(Of Tok) From {Raw("SELECT group_concat(__x, '') FROM (SELECT " & InsertAlias(body.Substring(sel + 7)) & ")")}
-                Return r
+                Return New List(Of Tok) From {Raw("SELECT group_concat(__x, '') FROM (SELECT " & InsertAlias(body.Substring(sel + 7)) & ")")}
             ElseIf k.Kind = TK.Word AndAlso (k.Is_("LEFT", "RIGHT") OrElse Not (Breakers.Contains(k.Text) OrElse NotFunctions.Contains(k.Text))) AndAlso i + 1 < t.Count AndAlso t(i + 1).IsOp("(") Then
                 Dim j = Lexer.Close(t, i + 1)
                 u.AddRange(FunctionCall(k, t.GetRange(i + 2, j - i - 2)))
