@@ -237,9 +237,9 @@ Partial Public Class Session
         End While
         DateLiterals(units)
         If Not setList Then NumbersWithText(units)
-        Dim r2 = FlattenUnits(AdditiveChains(units, atom))
-        If limit IsNot Nothing Then r2.Add(Raw("LIMIT " & limit))
-        Return r2
+        Dim r = FlattenUnits(AdditiveChains(units, atom))
+        If limit IsNot Nothing Then r.Add(Raw("LIMIT " & limit))
+        Return r
     End Function
 
     Private Shared ReadOnly Comparisons As String() = {"=", "<>", "!=", "<", ">", "<=", ">="}
