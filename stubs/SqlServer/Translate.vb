@@ -217,8 +217,7 @@ Partial Public Class Session
                     u.Add(Raw(ResolveName(parts, dummy) & ".*"))
                 Else
                     Dim isView As Boolean
-                    Dim s = ResolveName(parts, isView)
-                    u.Add(Raw(s))
+                    u.Add(Raw(ResolveName(parts, isView)))
                     ' A system view needs an alias of its own when the query gives none.
                     If isView AndAlso Not (j < t.Count AndAlso (t(j).Is_("AS") OrElse (t(j).IsName AndAlso Not (t(j).Kind = TK.Word AndAlso (Breakers.Contains(t(j).Text) OrElse {"GROUP", "ORDER", "WHERE", "LEFT", "RIGHT", "INNER", "JOIN", "CROSS", "FULL", "UNION", "HAVING"}.Contains(t(j).Up)))))) Then
                         u.Add(Raw("[" & parts.Last().Text & "]"))
