@@ -203,30 +203,30 @@ Partial Public Class Session
             found = Query("SELECT params, body FROM " & SchemaFor("master") & ".__procedures WHERE name = '" & name.Replace("'", "''") & "'")
         End If
         If found.Rows.Count = 0 Then Throw New SqlError(2812, "Could not find stored procedure '" & name & "'.")
-        Dim defs2 = ParseParams(ResultSet.AsText(found.Rows(0)(0)))
-        Dim scope2 As New Dictionary(Of String, Object)(StringComparer.OrdinalIgnoreCase)
-        Dim types2 As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
+        Dim procDefs = ParseParams(ResultSet.AsText(found.Rows(0)(0)))
+        Dim procScope As New Dictionary(Of String, Object)(StringComparer.OrdinalIgnoreCase)
+        Dim procTypes As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
         Dim pos = 0
         For Each a In args
-            Dim d = If(a.Name IsNot Nothing, defs2.FirstOrDefault(Function(x) String.Equals(x.Name, a.Name, StringComparison.OrdinalIgnoreCase)), If(pos < defs2.Count, defs2(pos), Nothing))
+            Dim d = If(a.Name IsNot Nothing, procDefs.FirstOrDefault(Function(x) String.Equals(x.Name, a.Name, StringComparison.OrdinalIgnoreCase)), If(pos < procDefs.Count, procDefs(pos), Nothing))
             If a.Name Is Nothing Then pos += 1
             If d Is Nothing Then Throw New SqlError(8144, "Procedure or function " & name & " has too many arguments specified.")
-            scope2(d.Name) = If(Funcs.IsNull(a.Value), DBNull.Value, Funcs.ConvertTo(d.Type, a.Value, 0))
+            procScope(d.Name) = If(Funcs.IsNull(a.Value), DBNull.Value, Funcs.ConvertTo(d.Type, a.Value, 0))
         Next
-        For Each d In defs2
-            types2(d.Name) = d.Type
-            If Not scope2.ContainsKey(d.Name) Then
+        For Each d In procDefs
+            procTypes(d.Name) = d.Type
+            If Not procScope.ContainsKey(d.Name) Then
                 If d.DefaultToks Is Nothing Then Throw New SqlError(201, "Procedure or function '" & name & "' expects parameter '@" & d.Name & "', which was not supplied.")
-                scope2(d.Name) = Scalar(d.DefaultToks)
+                procScope(d.Name) = Scalar(d.DefaultToks)
             End If
         Next
-        Dim rv = RunNested(ResultSet.AsText(found.Rows(0)(1)), scope2, types2, True)
+        Dim rv = RunNested(ResultSet.AsText(found.Rows(0)(1)), procScope, procTypes, True)
         ' OUTPUT arguments take the parameters' last values.
         pos = 0
         For Each a In args
-            Dim d = If(a.Name IsNot Nothing, defs2.FirstOrDefault(Function(x) String.Equals(x.Name, a.Name, StringComparison.OrdinalIgnoreCase)), If(pos < defs2.Count, defs2(pos), Nothing))
+            Dim d = If(a.Name IsNot Nothing, procDefs.FirstOrDefault(Function(x) String.Equals(x.Name, a.Name, StringComparison.OrdinalIgnoreCase)), If(pos < procDefs.Count, procDefs(pos), Nothing))
             If a.Name Is Nothing Then pos += 1
-            If a.OutVar IsNot Nothing AndAlso d IsNot Nothing Then vars(a.OutVar) = scope2(d.Name)
+            If a.OutVar IsNot Nothing AndAlso d IsNot Nothing Then vars(a.OutVar) = procScope(d.Name)
         Next
         Return rv
     End Function
