@@ -141,8 +141,8 @@ Partial Public Class Session
             q.AddRange(t.Skip(e))
             Dim rs = Query(Lexer.Join(Expr(q)))
             ' The identity property goes with the column unless rows come from a join or union, as in SQL Server.
-            Dim fromAt2 = Lexer.FindTop(q, 0, "FROM")
-            If q.Any(Function(x) x.Is_("JOIN", "UNION")) OrElse (fromAt2 > 0 AndAlso q.Skip(fromAt2).Any(Function(x) x.IsOp(","))) Then rs.Columns.ForEach(Sub(c) c.Identity = False)
+            Dim fromInQuery = Lexer.FindTop(q, 0, "FROM")
+            If q.Any(Function(x) x.Is_("JOIN", "UNION")) OrElse (fromInQuery > 0 AndAlso q.Skip(fromInQuery).Any(Function(x) x.IsOp(","))) Then rs.Columns.ForEach(Sub(c) c.Identity = False)
             CreateTableFrom(target, rs)
             SendCount(rs.Rows.Count)
             Return
