@@ -267,11 +267,10 @@ Public Module Catalog
             rs.Columns.Add(Col(c.Substring(0, sp), c.Substring(sp + 1)))
         Next
         Dim g = Guid.NewGuid().ToString()
-        Dim row As Object() = {h("backup_name"), DBNull.Value, 1L, DBNull.Value, 0L, 1L, 2L, "sa", "SQLSTANDIN", h("database_name"), 904L, h("crdate"),
+        rs.Rows.Add(New Object() {h("backup_name"), DBNull.Value, 1L, DBNull.Value, 0L, 1L, 2L, "sa", "SQLSTANDIN", h("database_name"), 904L, h("crdate"),
             h("size"), 1L, 2L, 1L, 0L, h("started"), h("finished"), 52L, 0L, 1033L, 196609L, 150L, 4608L, 15L, 0L, 2000L, Environment.MachineName,
             512L, g, g, "Latin1_General_CI_AS", g, 0L, 0L, 0L, 0L, 0L, 0L, 0L, 0L, 0L, 0L, g, DBNull.Value, "SIMPLE", DBNull.Value, DBNull.Value, "Database", g,
-            h("size"), 0L, DBNull.Value, DBNull.Value, DBNull.Value}
-        rs.Rows.Add(row)
+            h("size"), 0L, DBNull.Value, DBNull.Value, DBNull.Value})
         Return rs
     End Function
 
