@@ -43,8 +43,7 @@ Partial Public Class Session
     ' ---- connection to the current database ----
 
     Public Sub OpenDb()
-        Dim file = Catalog.FilePath(Database)
-        Db = Catalog.OpenFile(file)
+        Db = Catalog.OpenFile(Catalog.FilePath(Database))
         dbGen = Catalog.Generation(Database)
         attached.Clear() : attachedGen.Clear()
         Catalog.Exec(Db, "CREATE TABLE IF NOT EXISTS __procedures (name TEXT PRIMARY KEY COLLATE NOCASE, params TEXT, body TEXT)")
