@@ -271,8 +271,7 @@ Partial Public Class Session
 
     Private Sub CreateTable(t As List(Of Tok))
         Dim open = t.FindIndex(Function(x) x.IsOp("("))
-        Dim nameToks = t.GetRange(2, open - 2)
-        Dim name = TableName(nameToks)
+        Dim name = TableName(t.GetRange(2, open - 2))
         Dim td = ParseTable(t.GetRange(open + 1, Lexer.Close(t, open) - open - 1))
         Dim temp = name.StartsWith("[#")
         NonQuery(td.ToSqlite(name, temp))
