@@ -472,8 +472,7 @@ Partial Public Class Session
                 Assign(t(1).Text, Scalar(t.Skip(3).ToList()))
             Else
                 ' SET @v += expr and the like.
-                Dim op = t(eq).Text
-                Dim e As New List(Of Tok) From {t(1), New Tok(TK.Op, op)}
+                Dim e As New List(Of Tok) From {t(1), New Tok(TK.Op, t(eq).Text)}
                 e.AddRange(t.Skip(4))
                 Assign(t(1).Text, Scalar(e))
             End If
