@@ -74,8 +74,7 @@ Public Class DataGridViewAutoFilterColumnHeaderCell
 
     Private Sub Grid_ColumnHeaderMouseClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles Grid.ColumnHeaderMouseClick
         If e.ColumnIndex <> ColumnIndex OrElse e.Button <> System.Windows.Forms.MouseButtons.Left OrElse OwningColumn Is Nothing Then Return
-        Dim size = Grid.GetCellDisplayRectangle(ColumnIndex, -1, False).Size
-        If ButtonBounds(size).Contains(e.X, e.Y) Then
+        If ButtonBounds(Grid.GetCellDisplayRectangle(ColumnIndex, -1, False).Size).Contains(e.X, e.Y) Then
             ShowDropDown()
         ElseIf OwningColumn.SortMode <> DataGridViewColumnSortMode.NotSortable AndAlso Grid.DataSource IsNot Nothing Then
             Dim descending = Grid.SortedColumn Is OwningColumn AndAlso Grid.SortOrder = System.Windows.Forms.SortOrder.Ascending
