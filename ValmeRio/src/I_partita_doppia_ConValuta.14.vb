@@ -73,7 +73,7 @@ Partial Friend Class I_partita_doppia_ConValuta
                 MsgBox(S_WrongDate(), MsgBoxStyle.Critical)
                 Data.Focus()
             Else
-                If IsDate(Data_report.Text) = False Or CDate(Data_report.Text) = CDate(Today) Then
+                If IsDate(Data_report.Text) = False Or CDate(Data_report.Text) = Today Then
                     Data_report.Text = Data.Text
                 End If
                 With Data_report
