@@ -60,7 +60,7 @@ Public Class SvisteAvviaBilanciEBustePagaHQTests
         Scegli(f, "DCValute", 1001)
         ' The job asks whether to use the field and whether to export the detail: Yes to both.
         Dim cartella As String = Nothing
-        Issue46Tests.Si(Sub() cartella = Salvando(Sub() Azienda.Evento(Controllo(f, "Button5"), "OnClick", EventArgs.Empty)))
+        IdPagamentoNulloTests.Si(Sub() cartella = Salvando(Sub() Azienda.Evento(Controllo(f, "Button5"), "OnClick", EventArgs.Empty)))
         Using libro As New ClosedXML.Excel.XLWorkbook(IO.Directory.GetFiles(cartella, "FinFlows*.xlsx").Single())
             Dim foglio = libro.Worksheet("List")
             Dim totale = foglio.Column(1).CellsUsed().Single(Function(c) c.GetString() = "Roma Total")

@@ -55,7 +55,7 @@ Public Class SvisteBustePagaHQCorrTests
         Dim g = CType(Controllo(f, "DGBustaPaga"), DataGridView)
         g.CurrentCell = Riga(g, 1, 3).Cells("Description")
         Azienda.ModaliChiuse(Sub() Azienda.Evento(g, "OnDoubleClick", EventArgs.Empty))
-        Issue46Tests.Si(Sub() CType(Controllo(f, "BPNCommand3"), Button).PerformClick())
+        IdPagamentoNulloTests.Si(Sub() CType(Controllo(f, "BPNCommand3"), Button).PerformClick())
         Assert.Equal("1:180:30 2:150:0", Righe("IdProg, EuroDepositi, EuroPrelievi"))
     End Sub
 

@@ -25,7 +25,7 @@ Public Class SvisteDatiPersiTests
         Dim riga = g.Rows.Cast(Of DataGridViewRow).First(Function(r) CInt(r.Cells("id").Value) = 2)
         g.CurrentCell = riga.Cells.Cast(Of DataGridViewCell).First(Function(c) c.Visible)
         Azienda.Evento(g, "OnDoubleClick", EventArgs.Empty)
-        Issue46Tests.Si(Sub() CType(Controllo(f, "Command1"), Button).PerformClick())
+        IdPagamentoNulloTests.Si(Sub() CType(Controllo(f, "Command1"), Button).PerformClick())
         Assert.Equal({1}, Azienda.Sql(Ditta.Db, "select ID from CespitiProceduraAcquisti").Rows.Cast(Of DataRow).Select(Function(r) CInt(r(0))))
     End Sub
 

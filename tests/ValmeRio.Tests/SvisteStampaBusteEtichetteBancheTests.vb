@@ -24,7 +24,7 @@ Public Class SvisteStampaBusteEtichetteBancheTests
         Azienda.Sql(db, "insert into bustedettaglio (IdBusta, IdProgetto, IDConto, ImportoDepositi, EuroDepositi, EuroPrelievi, Description) values (7001, 10000002, 100, 1000, 1000, 0, @p0)", "Stipendio")
         Azienda.Sql(db, "insert into bustetesta (IdBusta, IDContatto, Debito_Credito, DataBusta, DataReport, IdValuta, NumeroTransazione, NettoInBusta, AltreTrattenute) values (7002, 4003, 'Credito', @p0, @p0, 1001, 7002, 50, 0)", New Date(2024, 3, 20))
         Azienda.Sql(db, "insert into bustedettaglio (IdBusta, IdProgetto, IDConto, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi, Description) values (7002, 10000002, 100, 50, 0, 50, 0, @p0)", "Rimborso")
-        SvisteIssue47aTests.StampaCostiPerProgetto2024()
+        SvisteBustePagaTests.StampaCostiPerProgetto2024()
         Dim t = Azienda.Sql(db, "select BusteTesta_IdBusta, OneriProgetto, CostoValProgetto, CostoEuroProgetto from tmpStampaBusteProgetti order by BusteTesta_IdBusta")
         Assert.Equal("7001:300:1000:1000 7002:0:-50:-50", String.Join(" ", t.Rows.Cast(Of DataRow).Select(Function(r) String.Join(":", r.ItemArray.Select(Function(v) If(IsDBNull(v), "null", CDec(v).ToString("0")))))))
     End Sub
