@@ -26,6 +26,8 @@ Public Class SvisteIntroitiEMovimentiAperturaTests
         Next
         Azienda.Campo("VariabiliComuni", "NomeContabilità") = "Partitadoppia"
         Azienda.Campo("VariabiliComuni", "F_FiltraInroiti") = True
+        Azienda.Campo("VariabiliComuni", "Id_conto") = 0.0
+        Azienda.Campo("VariabiliComuni", "Id_Progetto") = 0.0
         Try
             Dim f = Apri("MovimentiFiltri_Pd")
             Controllo(f, "DataInizio").Text = "01/06/2024"

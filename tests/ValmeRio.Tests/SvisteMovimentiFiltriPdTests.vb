@@ -19,6 +19,8 @@ Public Class SvisteMovimentiFiltriPdTests
     Private Shared Function Elenco() As Form
         Azienda.Campo("VariabiliComuni", "NomeContabilità") = "Partitadoppia"
         Azienda.Campo("VariabiliComuni", "Id_Fornitore") = 0.0
+        Azienda.Campo("VariabiliComuni", "Id_conto") = 0.0
+        Azienda.Campo("VariabiliComuni", "Id_Progetto") = 0.0
         Dim f = Apri("MovimentiFiltri_Pd")
         Controllo(f, "DataInizio").Text = "01/07/2025"
         Controllo(f, "DataFine").Text = "31/07/2025"
