@@ -19,14 +19,14 @@ Public Class SvisteCambiUicEBilancioAgenziaTests
     ''' year's).</summary>
     <Fact>
     Public Sub OgniAnnoDiUnaValutaPrendeIlSuoCambio()
-        Azienda.Campo("ApriDbSede", "NomePc") = "Prova78c"
-        Azienda.Sql(Ditta.Db, "create table PartitaDoppiaDiffCambiProva78c (DataTransazione datetime NULL, DataFattura datetime NULL, IdValuta int NULL, idprogettorendiconto int NULL, idsedecompetenza int NULL, ImportoDepositi decimal(18,2) NULL, ImportoPrelievi decimal(18,2) NULL, EuroDepositiInforEuro decimal(18,4) NULL, EuroPrelieviInforEuro decimal(18,4) NULL)")
+        Azienda.Campo("ApriDbSede", "NomePc") = "ProvaCambi"
+        Azienda.Sql(Ditta.Db, "create table PartitaDoppiaDiffCambiProvaCambi (DataTransazione datetime NULL, DataFattura datetime NULL, IdValuta int NULL, idprogettorendiconto int NULL, idsedecompetenza int NULL, ImportoDepositi decimal(18,2) NULL, ImportoPrelievi decimal(18,2) NULL, EuroDepositiInforEuro decimal(18,4) NULL, EuroPrelieviInforEuro decimal(18,4) NULL)")
         For Each anno In {2023, 2024}
-            Azienda.Sql(Ditta.Db, "insert into PartitaDoppiaDiffCambiProva78c (DataTransazione, DataFattura, IdValuta, idprogettorendiconto, idsedecompetenza, ImportoDepositi, ImportoPrelievi) values (@p0, @p0, 1002, 10000001, 1, 1000, 0)", New Date(anno, 6, 30))
+            Azienda.Sql(Ditta.Db, "insert into PartitaDoppiaDiffCambiProvaCambi (DataTransazione, DataFattura, IdValuta, idprogettorendiconto, idsedecompetenza, ImportoDepositi, ImportoPrelievi) values (@p0, @p0, 1002, 10000001, 1, 1000, 0)", New Date(anno, 6, 30))
             Azienda.Sql(Ditta.Db, "insert into CambiUic (IsoValuta, Inizio, Fine, Tasso) values ('KES', @p0, @p1, @p2)", New Date(anno, 1, 1), New Date(anno, 12, 31), If(anno = 2023, 100, 200))
         Next
         Azienda.ModaliChiuse(Sub() Azienda.Chiama("GestioneDifferenzecambi", "Applica_UICDifC", New Date(2023, 1, 1), New Date(2024, 12, 31), 0))
-        Dim euro = Azienda.Sql(Ditta.Db, "select EuroDepositiInforEuro from PartitaDoppiaDiffCambiProva78c order by DataTransazione")
+        Dim euro = Azienda.Sql(Ditta.Db, "select EuroDepositiInforEuro from PartitaDoppiaDiffCambiProvaCambi order by DataTransazione")
         Assert.Equal({10D, 5D}, euro.Rows.Cast(Of DataRow).Select(Function(r) CDec(r(0))))
     End Sub
 

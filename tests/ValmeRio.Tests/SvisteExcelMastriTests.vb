@@ -12,7 +12,7 @@ Public Class SvisteExcelMastriTests
     Public Sub New(ditta As Azienda)
         MyBase.New(ditta)
         If Azienda.Sql(ditta.Db, "select * from contatti where IdContatto = 58").Rows.Count = 0 Then
-            Azienda.Sql(ditta.Db, "insert into contatti (IdContatto, NomeSocietà) values (58, @p0)", "Fornitore 58h")
+            Azienda.Sql(ditta.Db, "insert into contatti (IdContatto, NomeSocietà) values (58, @p0)", "Fornitore 58")
             For Each r In {New Object() {5801, New Date(2034, 12, 20), New Date(2035, 1, 10), 100}, New Object() {5802, New Date(2034, 6, 1), New Date(2034, 6, 1), 40}}
                 Azienda.Sql(ditta.Db, "insert into partitadoppia (NumeroTransazione, IdSede, DataTransazione, DataReport, IdConto, IdProgetto, IdProgettoRendiconto, IdValuta, IdContatto, ImportoDepositi, ImportoPrelievi, DareRendiconto, AvereRendiconto) values (@p0, 2, @p1, @p2, 100, 10000002, 10000002, 1002, 58, @p3, 0, @p3, 0)", r(0), r(1), r(2), r(3))
             Next

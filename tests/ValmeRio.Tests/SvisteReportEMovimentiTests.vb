@@ -23,10 +23,10 @@ Public Class SvisteReportEMovimentiTests
     <Fact>
     Public Sub IReportInValutaLeggonoLaContabilitaDelProgetto()
         Dim db = Ditta.Db
-        Azienda.Sql(db, "update progetti set Description = @p0, IdDateStart = @p1, IdDateEnd = @p2, IdDateProroga = @p2 where ID = 10000001", "Budget47", New Date(2024, 1, 1), New Date(2024, 12, 31))
-        Azienda.Chiama("funzioniSynchroTabelleStandard", "CreaTabellaBudget", "Budget47")
+        Azienda.Sql(db, "update progetti set Description = @p0, IdDateStart = @p1, IdDateEnd = @p2, IdDateProroga = @p2 where ID = 10000001", "BudgetReport", New Date(2024, 1, 1), New Date(2024, 12, 31))
+        Azienda.Chiama("funzioniSynchroTabelleStandard", "CreaTabellaBudget", "BudgetReport")
         Azienda.Sql(db, "insert into conti (IdConto, NomeConto, ContoReport, IdChiave, IdProgetto, IDTipoConto, IdMastro) values (300, @p0, '01.01.01.1', '01.01.01.1', 10000001, 1, 4)", "Staff")
-        Azienda.Sql(db, "insert into Budget47 (IDConto, ContoReport, Nomeconto, Budgetapproved, Budget_1_1) values (300, '01.01.01.1', @p0, 1000, 500)", "Staff")
+        Azienda.Sql(db, "insert into BudgetReport (IDConto, ContoReport, Nomeconto, Budgetapproved, Budget_1_1) values (300, '01.01.01.1', @p0, 1000, 500)", "Staff")
         Azienda.Sql(db, "insert into datereport (id, KindOfReport, periodo, IdData) values (10000001, 'Report', 1, @p0), (10000001, 'Report', 2, @p1)", New Date(2024, 6, 30), New Date(2024, 12, 31))
         Azienda.Sql(db, "insert into gruppicoge (IDGruppo, IdGruppi, Gruppi, category, IDMacro) values (33, 'C.IV.1.2', @p0, 'A', 3)", "Banche locali")
         ' Command8 reads the state of the project's office.
