@@ -189,8 +189,7 @@ Partial Public Class Session
                 ' SELECT x ... FOR XML PATH('') joins the rows' text.
                 Dim body = Lexer.Join(FlattenUnits(AdditiveChains(units, atom))) & If(limit IsNot Nothing, " LIMIT " & limit, "")
                 Dim sel = body.IndexOf("SELECT ", StringComparison.OrdinalIgnoreCase)
-                Dim r As New List(Of Tok) From {Raw("SELECT group_concat(__x, '') FROM (SELECT " & InsertAlias(body.Substring(sel + 7)) & ")")}
-                Return r
+                Return New List(Of Tok) From {Raw("SELECT group_concat(__x, '') FROM (SELECT " & InsertAlias(body.Substring(sel + 7)) & ")")}
             ElseIf k.Kind = TK.Word AndAlso (k.Is_("LEFT", "RIGHT") OrElse Not (Breakers.Contains(k.Text) OrElse NotFunctions.Contains(k.Text))) AndAlso i + 1 < t.Count AndAlso t(i + 1).IsOp("(") Then
                 Dim j = Lexer.Close(t, i + 1)
                 u.AddRange(FunctionCall(k, t.GetRange(i + 2, j - i - 2)))
@@ -218,8 +217,7 @@ Partial Public Class Session
                     u.Add(Raw(ResolveName(parts, dummy) & ".*"))
                 Else
                     Dim isView As Boolean
-                    Dim s = ResolveName(parts, isView)
-                    u.Add(Raw(s))
+                    u.Add(Raw(ResolveName(parts, isView)))
                     ' A system view needs an alias of its own when the query gives none.
                     If isView AndAlso Not (j < t.Count AndAlso (t(j).Is_("AS") OrElse (t(j).IsName AndAlso Not (t(j).Kind = TK.Word AndAlso (Breakers.Contains(t(j).Text) OrElse {"GROUP", "ORDER", "WHERE", "LEFT", "RIGHT", "INNER", "JOIN", "CROSS", "FULL", "UNION", "HAVING"}.Contains(t(j).Up)))))) Then
                         u.Add(Raw("[" & parts.Last().Text & "]"))
@@ -238,9 +236,9 @@ Partial Public Class Session
         End While
         DateLiterals(units)
         If Not setList Then NumbersWithText(units)
-        Dim r2 = FlattenUnits(AdditiveChains(units, atom))
-        If limit IsNot Nothing Then r2.Add(Raw("LIMIT " & limit))
-        Return r2
+        Dim r = FlattenUnits(AdditiveChains(units, atom))
+        If limit IsNot Nothing Then r.Add(Raw("LIMIT " & limit))
+        Return r
     End Function
 
     Private Shared ReadOnly Comparisons As String() = {"=", "<>", "!=", "<", ">", "<=", ">="}
