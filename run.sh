@@ -135,10 +135,10 @@ test_project() {
     ln -sfn "$w/C:" "$(dirname "$dll")/C:"
     # The runner makes no app domain (Mono's unloading of one can hang it after the last test):
     # a copy of it runs from the test's folder with the test's config, and a hung run stops
-    # at the time limit (ValmeRio.Tests alone takes ten minutes or more on a slow machine).
+    # at the time limit (ValmeRio.Tests alone takes ten minutes, and twenty-five or more on a slow machine).
     cp -n "$(dirname "$XUNIT")"/xunit.* "$(dirname "$dll")/"
     cp "$dll.config" "$(dirname "$dll")/xunit.console.exe.config" 2>/dev/null || true
-    (cd "$w" && timeout -k 30 1500 mono "$(dirname "$dll")/xunit.console.exe" "$dll" -parallel none -noshadow -appdomains denied) || rc=$?
+    (cd "$w" && timeout -k 30 2700 mono "$(dirname "$dll")/xunit.console.exe" "$dll" -parallel none -noshadow -appdomains denied) || rc=$?
     kill "$SERVER_PID"; wait "$SERVER_PID" 2>/dev/null || true
     return $rc
 }
