@@ -283,7 +283,7 @@ errori:
         End If
         rs.Close()
     End Function
-    Public Function F_DescStato(ByRef C_Stato) As Double
+    Public Function F_DescStato(ByRef C_Stato) As String
         Dim rs2 As New ADODB.Recordset
 
         F_DescStato = ""

@@ -256,7 +256,7 @@ err_:
 		
 	End Function
 	
-	Public Function F_DescStato(ByRef C_Stato As Object) As Double
+	Public Function F_DescStato(ByRef C_Stato As Object) As String
 		
 		Dim DescSTato As ADODB.Recordset
 		DescSTato = New ADODB.Recordset

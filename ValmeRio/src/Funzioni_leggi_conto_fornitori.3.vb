@@ -486,7 +486,7 @@ wexit:
 
     End Function
 
-    Function F_DescStato(ByRef C_Stato) As Double
+    Function F_DescStato(ByRef C_Stato) As String
 
         Dim rs As New ADODB.Recordset
 
