@@ -1077,7 +1077,7 @@ L0:
     End Function
     Public Function Controlla_dati(ByRef Stringa_dato As String) As String
         'serve a controllare che  nelle ricerche sui like non ci siano caratteri non ammessi
-        Stringa_dato = Replace(Stringa_dato, "'", "\'")
+        Stringa_dato = Replace(Stringa_dato, "'", "''")
 
         Return Stringa_dato
 

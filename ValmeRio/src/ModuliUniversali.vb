@@ -1029,7 +1029,7 @@ Err1:
     Public Function Controlla_dati(ByRef Stringa_dato As String) As String
 
         ' Stringa_dato is ByRef, so the caller's string changes as well.
-        Stringa_dato = Replace(Stringa_dato, "'", "\'")
+        Stringa_dato = Replace(Stringa_dato, "'", "''")
 
         Return Stringa_dato
     End Function

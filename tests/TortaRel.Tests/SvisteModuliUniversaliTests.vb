@@ -1,0 +1,19 @@
+Imports Xunit
+
+''' <summary>
+''' Slips in the shared helpers of 002 (ModuliUniversali), through the module's own code on a
+''' company opened as the splash opens it: a value quoted for a statement (Controlla_dati).
+''' </summary>
+<Collection("Programma")>
+Public Class SvisteModuliUniversaliTests
+    Private Shared ReadOnly Ditta As String = NuovaAzienda()
+
+    ''' <summary>Controlla_dati: a value with an apostrophe, quoted by it into a statement run by
+    ''' EseguiSqlComm, is stored as typed.</summary>
+    <Fact>
+    Public Sub UnValoreConApostrofoVieneScritto()
+        Dim valore = "Costa d'Avorio"
+        EseguiSqlComm("INSERT INTO stati (DescStato) VALUES ('" & ModuliUniversali.Controlla_dati(valore) & "')")
+        Assert.Equal({"Costa d'Avorio"}, Sql(Ditta, "SELECT DescStato FROM stati").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToArray())
+    End Sub
+End Class
