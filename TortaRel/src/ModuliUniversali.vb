@@ -206,8 +206,8 @@ L0:
         cs_Temp.Open()
 
         On Error GoTo L1
-        ' A failed Close jumps to L1 and resumes at L0. The handler stays active, so a later
-        ' failure in building or opening cs also returns to L0 and repeats the attempt.
+        ' A failed Close jumps to L1 and goes on at L0. A later failure in building or opening
+        ' cs goes on with the next statement too, so cs is left closed with no retry.
         cs.Close()
 L0:
         'Add security information.
@@ -218,7 +218,7 @@ L0:
 
         Exit Sub
 L1:
-        Resume L0
+        Resume Next
     End Sub
     Public Sub Cs_close(ByVal CsC As SqlClient.SqlConnection,
                         ByVal CommandC As SqlClient.SqlCommand)
@@ -256,7 +256,7 @@ L0:
 
         Exit Sub
 L1:
-        Resume L0
+        Resume Next
     End Sub
     Public Sub Apri_Cs2()
         Dim cnInternet As String
@@ -286,7 +286,7 @@ L0:
         cs2.Open()
         Exit Sub
 L1:
-        Resume L0
+        Resume Next
     End Sub
 
     Public Sub Apri_Cs3()
@@ -312,7 +312,7 @@ L0:
         cs3.Open()
         Exit Sub
 L1:
-        Resume L0
+        Resume Next
     End Sub
     Public Sub Apri_Cs4()
         Dim cnInternet As String
@@ -338,7 +338,7 @@ L0:
         cs4.Open()
         Exit Sub
 L1:
-        Resume L0
+        Resume Next
     End Sub
     Public Sub Apri_Cs5()
         Dim cnInternet As String
@@ -363,7 +363,7 @@ L0:
         cs5.Open()
         Exit Sub
 L1:
-        Resume L0
+        Resume Next
 
 
     End Sub
@@ -389,7 +389,7 @@ L0:
         cs6.Open()
         Exit Sub
 L1:
-        Resume L0
+        Resume Next
 
 
     End Sub

@@ -158,8 +158,8 @@ L0:
 		cs_Temp = New SqlClient.SqlConnection(St)
 		cs_Temp.Open()
 
-        ' A failure in Close or Open jumps to L1, which resumes at L0 and rebuilds the string, so
-        ' this sub returns only once cs has opened.
+        ' A failure in Close or Open jumps to L1, which goes on with the next statement, so a
+        ' failed Open leaves cs closed with no retry.
         On Error GoTo L1
         cs.Close()
 L0:
@@ -169,7 +169,7 @@ L0:
 
         Exit Sub
 L1:
-        Resume L0
+        Resume Next
     End Sub
     Public Sub Apri_CsIni()
 
@@ -217,7 +217,7 @@ L0:
 
 
 
-        ' Same retry as in Apri_Cs: returns only once cs1 has opened.
+        ' Same as in Apri_Cs: a failed Open leaves cs1 closed with no retry.
         On Error GoTo L1
         cs1.Close()
 L0:
@@ -227,7 +227,7 @@ L0:
 
         Exit Sub
 L1:
-        Resume L0
+        Resume Next
     End Sub
     Public Sub Apri_Cs2()
         Dim St As String
@@ -243,7 +243,7 @@ L1:
         cs_Temp = New SqlClient.SqlConnection(St)
         cs_Temp.Open()
 
-        ' Same retry: returns only once cs2 has opened.
+        ' Same as in Apri_Cs: a failed Open leaves cs2 closed with no retry.
         On Error GoTo L1
 L0:
         Stringa = StringaApCs()
@@ -252,7 +252,7 @@ L0:
 
         Exit Sub
 L1:
-        Resume L0
+        Resume Next
     End Sub
     Public Sub Apri_Cs3()
         Dim St As String
@@ -266,7 +266,7 @@ L1:
         cs_Temp = New SqlClient.SqlConnection(St)
         cs_Temp.Open()
 
-        ' Same retry: returns only once cs3 has opened.
+        ' Same as in Apri_Cs: a failed Open leaves cs3 closed with no retry.
         On Error GoTo L1
         cs3.Close()
 L0:
@@ -276,7 +276,7 @@ L0:
 
         Exit Sub
 L1:
-        Resume L0
+        Resume Next
     End Sub
     Public Sub Apri_Cs4()
         Dim St As String
@@ -290,7 +290,7 @@ L1:
         cs_Temp = New SqlClient.SqlConnection(St)
         cs_Temp.Open()
 
-        ' Same retry: returns only once cs4 has opened.
+        ' Same as in Apri_Cs: a failed Open leaves cs4 closed with no retry.
         On Error GoTo L1
         cs4.Close()
 L0:
@@ -300,7 +300,7 @@ L0:
 
         Exit Sub
 L1:
-        Resume L0
+        Resume Next
     End Sub
     Public Sub Apri_Cs5()
         Dim St As String
@@ -315,7 +315,7 @@ L1:
         cs_Temp.Open()
 
 
-        ' Same retry: returns only once cs5 has opened.
+        ' Same as in Apri_Cs: a failed Open leaves cs5 closed with no retry.
         On Error GoTo L1
         cs5.Close()
 L0:
@@ -325,7 +325,7 @@ L0:
 
         Exit Sub
 L1:
-        Resume L0
+        Resume Next
     End Sub
     Public Sub Apri_Cs6()
         Dim St As String
@@ -339,7 +339,7 @@ L1:
         cs_Temp = New SqlClient.SqlConnection(St)
         cs_Temp.Open()
 
-        ' Same retry: returns only once cs6 has opened.
+        ' Same as in Apri_Cs: a failed Open leaves cs6 closed with no retry.
         On Error GoTo L1
         cs6.Close()
 L0:
@@ -349,7 +349,7 @@ L0:
 
         Exit Sub
 L1:
-        Resume L0
+        Resume Next
     End Sub
 
     Public Function Apri_CsF() As Boolean
