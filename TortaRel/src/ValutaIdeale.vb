@@ -233,7 +233,7 @@ Errore:
                 ' Only rows with no calculated rate are removed. Rows with tassocalcolato set
                 ' survive, and the month query below finds and reuses them instead of adding a
                 ' second row.
-                EseguiSqlComm("delete from cambi where idprogetto = " & Id_progetto & " and idvaluta = " & .Fields!IdValuta.Value & " and (tassocalcolato = 0 or tassocalcolato is null)")
+                EseguiSqlComm("delete from cambi where idprogetto = " & C_Progetto & " and idvaluta = " & .Fields!IdValuta.Value & " and (tassocalcolato = 0 or tassocalcolato is null)")
                 DataI = DateSerial(Year(.Fields!DataInizio.Value), Month(.Fields!DataInizio.Value), 1)
                 ' DateSerial with day 0 yields the last day of the previous month, so Month + 1
                 ' and day 0 give the end of the start month. A start in March gives DataI March 1
@@ -256,7 +256,7 @@ Errore:
                     sql = sql & vbCrLf & " and"
                     sql = sql & vbCrLf & " month(inizio) = " & Month(DataI)
                     sql = sql & vbCrLf & ") and"
-                    sql = sql & vbCrLf & " idprogetto = " & Id_progetto
+                    sql = sql & vbCrLf & " idprogetto = " & C_Progetto
                     rrcd10.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
                     With rrcd10
                         ' A new period starts at rate 1 and TassoCalcolato 0, so a month missing
@@ -265,7 +265,7 @@ Errore:
                             .AddNew()
                             .Fields!IdValuta.Value = rrcd2.Fields!IdValuta.Value
                             .Fields!idsede.Value = rrcd2.Fields!idsede.Value
-                            .Fields!idprogetto.Value = Id_progetto
+                            .Fields!idprogetto.Value = C_Progetto
                             .Fields!TassoCalcolato.Value = 0
                             .Fields!Tasso.Value = 1
                             .Fields!Inizio.Value = DataI
@@ -309,7 +309,7 @@ Errore:
                 TblInput = TblInput & " from "
                 TblInput = TblInput & " cambi "
                 TblInput = TblInput & " where "
-                TblInput = TblInput & " idprogetto = " & Id_progetto
+                TblInput = TblInput & " idprogetto = " & C_Progetto
                 TblInput = TblInput & " and "
                 TblInput = TblInput & " idvaluta = " & .Fields!IdValuta.Value
                 rrcd11.Open(TblInput, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockOptimistic)
@@ -320,7 +320,7 @@ Errore:
                         TblInput = TblInput & " where "
                         TblInput = TblInput & " idvaluta= " & rrcd2.Fields!IdValuta.Value
                         TblInput = TblInput & " and "
-                        TblInput = TblInput & " idprogetto=" & Id_progetto
+                        TblInput = TblInput & " idprogetto=" & C_Progetto
                         TblInput = TblInput & " and "
                         TblInput = TblInput & " fine = "
                         ' CONVERT with style 102 is SQL Server syntax. The date is rebuilt from
