@@ -151,7 +151,7 @@ Partial Friend Class ImportaParziale
 
             Do Until .EOF
                 Comunica.Text = "Recupero Oneri ONG"
-                Call ImportaInHq1.Import_ProventiPartners(Nome_Db, NomeDbSynchro, .Fields("IdContoOng").Value, .Fields("idsede").Value, .Fields("Anno").Value)
+                Call ImportaInHq1.Import_ProgettiDettaglioRecuperi(Nome_Db, NomeDbSynchro, .Fields("IdContoOng").Value, .Fields("idsede").Value, .Fields("Anno").Value)
                 .MoveNext()
             Loop
             .Close()

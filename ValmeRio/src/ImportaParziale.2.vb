@@ -136,7 +136,7 @@ Partial Friend Class ImportaParziale
         While rs.EOF = False
             Comunica.Text = "Recupero Oneri ONG"
 
-            Import_ProventiPartners(Nome_Db, NomeDbSynchro, rs!IdContoOng, rs!idsede, rs!Anno)
+            Import_ProgettiDettaglioRecuperi(Nome_Db, NomeDbSynchro, rs!IdContoOng, rs!idsede, rs!Anno)
             rs.MoveNext()
         End While
         rs.Close()

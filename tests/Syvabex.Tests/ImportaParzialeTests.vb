@@ -64,4 +64,35 @@ Public Class ImportaParzialeTests
         Dim r = Azienda.Sql(Ditta.Db, "select Tasso from cambi where IdProgetto = 10000002")
         Assert.Equal({150}, r.Rows.Cast(Of DataRow).Select(Function(x) CInt(x(0))))
     End Sub
+
+    ''' <summary>Forecasts' import (Command1, Yes, the year 2024 typed in the InputBox) with the
+    ''' office's backup restored as this computer's synchro database: the office's recovery of
+    ''' charges of 2024 (account 610, office 2, 300 euro) reaches the books.</summary>
+    <Fact>
+    Public Sub IlRecuperoOneriDellaSedeArrivaConIPrevisionali()
+        Dim sy = "CogeDatiSynchro" & CStr(Azienda.Campo("ApriDbSede", "NomePc"))
+        Azienda.Sql("master", "BACKUP DATABASE [" & Ditta.Db & "] TO DISK = N'C:\coge\Backup\" & Ditta.Db & ".bak'")
+        Azienda.Sql("master", "RESTORE DATABASE [" & sy & "] FROM DISK = N'C:\coge\Backup\" & Ditta.Db & ".bak' WITH REPLACE")
+        Azienda.Sql(sy, "insert into ProgettiDettaglioRecuperi (IdContoOng, IdProgetto, IdContoProgetto, IdSede, Anno, Euro) values (610, 10000002, 700, 2, 2024, 300)")
+        Azienda.Campo("Variabili", "StringaSynchro") = Azienda.Campo("ApriDbSede", "ConnServer") & "Database=" & sy & ";"
+        Azienda.Campo("VariabiliComuni", "Id_sede") = 2.0
+        Dim f = Azienda.Maschera("ImportaParziale")
+        Azienda.ModaliChiuse(Sub() Azienda.Chiama("TreatForms", "LoadForm", "ImportaParziale", True))
+        ' The year asked by the InputBox, typed and confirmed.
+        Dim anno As New Timer With {.Interval = 300}
+        AddHandler anno.Tick, Sub()
+                                  For Each d In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso x.AcceptButton IsNot Nothing AndAlso x.GetType().Name <> "MessageBoxForm").ToList()
+                                      d.Controls.OfType(Of TextBox)().Single().Text = "2024"
+                                      d.AcceptButton.PerformClick()
+                                  Next
+                              End Sub
+        anno.Start()
+        Try
+            Azienda.ModaliChiuse(Sub() Azienda.Controllo(Of Button)(f, "Command1").PerformClick(), DialogResult.Yes)
+        Finally
+            anno.Dispose()
+        End Try
+        Dim r = Azienda.Sql(Ditta.Db, "select IdContoOng, IdProgetto, IdSede, Euro from ProgettiDettaglioRecuperi where Anno = 2024")
+        Assert.Equal({"610 10000002 2 300,00"}, r.Rows.Cast(Of DataRow).Select(Function(x) String.Join(" ", x.ItemArray.Select(Function(o) CStr(o)))))
+    End Sub
 End Class
