@@ -332,14 +332,16 @@ errHandler:
         ' questa è la ragione per cui se ne fai uno uguale all'altro devi cambiare
         ' perchè deve prevedere campi legati ad un IDENTITY, quello autonumber
         ' di conseguenza non deve essere elencato e filtrato sempre il padre "If Esistente"
+        ' (qui idPersona è elencato, tra F_Accendi e F_Spegni che attivano IDENTITY_INSERT)
         On Error GoTo errHandler
         Err.Clear()
         Ssql = ""
 
 
-' Idpersona appears in neither column list, so the target supplies its own Idpersona for each
-' copied row. The advance and detail exports keep a child only when its branch Idpersona equals an
-' Idpersona already present in the target Personale.
+' idPersona, the target's IDENTITY column, is copied with IDENTITY_INSERT on, so each copied row
+' keeps its branch idPersona and the advance and detail exports, which copy Idpersona as it is, find
+' their person in the target Personale.
+Ssql = Ssql & vbCrLf & F_Accendi(Nome_Database, "Personale")
 Ssql = Ssql & vbCrLf & "INSERT INTO [" & Replace(Nome_Database, "]", "]]") & "].[dbo].[Personale] ("
 Ssql = Ssql & vbCrLf & " [idProgetto]"
 Ssql = Ssql & vbCrLf & " ,[Tipo1]"
@@ -402,6 +404,7 @@ Ssql = Ssql & vbCrLf & " ,[Spese11]"
 Ssql = Ssql & vbCrLf & " ,[Spese12]"
 Ssql = Ssql & vbCrLf & " ,[SpeseP]"
 Ssql = Ssql & vbCrLf & " ,[SpeseD]"
+Ssql = Ssql & vbCrLf & " ,[idPersona]"
 Ssql = Ssql & vbCrLf & " )"
 Ssql = Ssql & vbCrLf & " SELECT "
 Ssql = Ssql & vbCrLf & " [idProgetto]"
@@ -465,6 +468,7 @@ Ssql = Ssql & vbCrLf & " ,[Spese11]"
 Ssql = Ssql & vbCrLf & " ,[Spese12]"
 Ssql = Ssql & vbCrLf & " ,[SpeseP]"
 Ssql = Ssql & vbCrLf & " ,[SpeseD]"
+Ssql = Ssql & vbCrLf & " ,[idPersona]"
 Ssql = Ssql & vbCrLf & " from [" & Replace(Syvabex.ApriDbSede.Nome_Db, "]", "]]") & "].[dbo].[Personale]"
 Ssql = Ssql & vbCrLf & " where "
 Ssql = Ssql & vbCrLf & " Exists ( select IDContatto  "
@@ -474,6 +478,7 @@ Ssql = Ssql & vbCrLf & " where "
 ' outer one is the branch Personale row.
 Ssql = Ssql & vbCrLf & " IDContatto = [" & Replace(Syvabex.ApriDbSede.Nome_Db, "]", "]]") & "].[dbo].[Personale].IDContatto"
 Ssql = Ssql & vbCrLf & ")"
+Ssql = Ssql & vbCrLf & F_Spegni(Nome_Database, "Personale")
 
 
         CreaEseguiSpExport(Ssql)
@@ -517,8 +522,8 @@ errHandler:
         Ssql = Ssql & vbCrLf & " Exists ( select Idpersona  "
         Ssql = Ssql & vbCrLf & " from [" & Replace(Nome_Database, "]", "]]") & "].[dbo].[Personale]"
         Ssql = Ssql & vbCrLf & " where "
-        ' The right-hand Idpersona is the branch value. It is compared with whatever Idpersona
-        ' values the target Personale holds, not with a value carried over by Export_Personale.
+        ' The right-hand Idpersona is the branch value. Export_Personale copies idPersona as it is,
+        ' so it is found in the target Personale when the person was copied.
         Ssql = Ssql & vbCrLf & " Idpersona = [" & Replace(Syvabex.ApriDbSede.Nome_Db, "]", "]]") & "].[dbo].[PersonaleAcconti].Idpersona"
         Ssql = Ssql & vbCrLf & ")"
 
