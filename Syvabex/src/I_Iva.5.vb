@@ -45,10 +45,14 @@ Partial Friend Class I_Iva
         If IsNt(C_ProgettoRendiconto) = False Then
             EseguiSqlComm("update " & NomeTemp & " set    idprogettorendiconto = " & C_ProgettoRendiconto)
         End If
-        ' AggiornaProgressivoIva is called again until IsNt no longer holds for rigasped.
-        Do
-            AggiornaProgressivoIva(Sezionale_Iva, tipoiva, rigasped)
-        Loop Until IsNt(rigasped) = False
+        ' Without a VAT number (no such VAT section, or a type it does not number) nothing is
+        ' posted and Errore tells Command1_Click to keep the entry.
+        AggiornaProgressivoIva(Sezionale_Iva, tipoiva, rigasped)
+        If IsNt(rigasped) Then
+            MsgBox("Numero IVA non assegnato: controllare sezionale e tipo IVA")
+            Errore = True
+            GoTo prossimo
+        End If
         ' Failures in these staging updates are skipped without a message.
         On Error Resume Next
         EseguiSqlComm("Update  " & NomeTemp & " set numerofattura = " & rigasped)

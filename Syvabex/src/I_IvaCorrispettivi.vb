@@ -934,12 +934,14 @@ Continua:
         ' Errors while drawing the numbers are passed over and the next statement runs. Errors
         ' while writing the rows, including those raised inside MemorizzaData, undo the posting.
         On Error Resume Next
-Salta_Fatt:
-        ' Draws the next receipts-register number for section Sezionale_Iva. The call repeats
-        ' until Nr_ContatoreI is set, so no row is written without a register number. There is no
-        ' limit on the retries.
+        ' Draws the next receipts-register number for section Sezionale_Iva. Without one (no such
+        ' section) no row is written: Errore tells the caller the receipt was not registered.
         Call AggiornaProgressivoIva(Sezionale_Iva, "C", Nr_ContatoreI)
-        If IsNothing.IsNt(Nr_ContatoreI) = True Then GoTo Salta_Fatt
+        If IsNothing.IsNt(Nr_ContatoreI) = True Then
+            ApriDbSede.Errore = True
+            MsgBox("Numero IVA non assegnato: controllare sezionale e tipo IVA")
+            Exit Sub
+        End If
 Salta:
         ' Same for the ledger transaction number. Both numbers are drawn before the first row is
         ' added and are shared by all three rows.

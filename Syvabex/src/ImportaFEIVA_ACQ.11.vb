@@ -35,15 +35,14 @@ Partial Public Class ImportaFEIVA_ACQ
             Call IdSedeGlobal()
         End If
 
-        Do
-
-
-
-            ' The call is repeated until IsNt no longer holds for LaRigaDocumento. That value then
-            ' becomes the VAT document number written into every temp row.
-            Call AggiornaProgressivoIva(Sezionale_Iva, Tipoiva, LaRigaDocumento)
-
-        Loop While IsNt(LaRigaDocumento)
+        ' LaRigaDocumento becomes the VAT document number written into every temp row. Without one
+        ' (no such VAT section, or a type it does not number) the posting ends here, before any
+        ' ledger row is written.
+        Call AggiornaProgressivoIva(Sezionale_Iva, Tipoiva, LaRigaDocumento)
+        If IsNt(LaRigaDocumento) Then
+            MsgBox("Numero IVA non assegnato: controllare sezionale e tipo IVA")
+            Exit Sub
+        End If
 
         ' From here until the handler is restored, a failing statement is skipped silently and the
         ' next one runs, except that a failure setting the VAT number ends the posting.

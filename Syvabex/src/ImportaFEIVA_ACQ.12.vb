@@ -28,11 +28,13 @@ Partial Public Class ImportaFEIVA_ACQ
 
         Dim numeroFatturaIva As Double
 
-OkLock:
         AggiornaProgressivoIva(Sezionale_Iva, Tipoiva, numeroFatturaIva)
 
+        ' Without a VAT number (no such VAT section, or a type it does not number) the posting ends
+        ' here, before any ledger row is written.
         If IsNothing.IsNt(numeroFatturaIva) Then
-            GoTo OkLock
+            MsgBox("Numero IVA non assegnato: controllare sezionale e tipo IVA")
+            Exit Sub
         End If
 
         On Error Resume Next

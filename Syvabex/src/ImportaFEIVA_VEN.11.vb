@@ -20,10 +20,13 @@ Partial Public Class ImportaFEIVA_VEN
         If IsNt(Identificasede.Id_SedeGlobale) = True Then
             Call Identificasede.IdSedeGlobal()
         End If
-' The VAT register number is requested again for as long as IsNt reports TransSum as unset.
-TryAgainiVA:
+        ' Without a VAT register number (no such VAT section, or a type it does not number) the
+        ' posting ends here, before any ledger row is written.
         Call AggiornaProgressivoIva(Sezionale_Iva, Tipoiva, TransSum)
-        If IsNt(TransSum) = True Then GoTo TryAgainiVA
+        If IsNt(TransSum) = True Then
+            MsgBox("Numero IVA non assegnato: controllare sezionale e tipo IVA")
+            Exit Sub
+        End If
         ' Failures in the numbering and the temp-table updates go to the error handler.
         On Error GoTo errorHandler
         'UPDATE DEL NUMERO PROGRESSIVO DI REGISTRAZIONE

@@ -41,12 +41,12 @@ Partial Public Class ImportaFEIVA_VEN
 
             Identificasede.IdSedeGlobal()
         End If
-' Repeats until AggiornaProgressivoIva returns a number, with no attempt count, so the VAT number
-' always comes from the VAT section and type in use.
-RiprovaProgressivo:
+        ' The VAT number comes from the VAT section and type in use. Without one (no such section,
+        ' or a type it does not number) the posting ends here, before any ledger row is written.
         Call AggiornaProgressivoIva(Sezionale_Iva, Tipoiva, NumFatturaIva)
         If IsNt(NumFatturaIva) Then
-            GoTo RiprovaProgressivo
+            MsgBox("Numero IVA non assegnato: controllare sezionale e tipo IVA")
+            Exit Sub
         End If
         ' Has no WHERE, so every temp row gets the VAT number; the queries below read it back as
         ' NumeroFatturaIVA for NumeroFattura.

@@ -111,4 +111,40 @@ Public Class SvisteImportaFEIvaVenditeTests
         Azienda.ModaliChiuse(Sub() f.GetType().GetMethod("CaricaDataReg", campi).Invoke(f, Nothing))
         Assert.Equal(#3/20/2024#, CDate(Azienda.Controllo(Of TextBox)(f, "Data").Text))
     End Sub
+
+    ''' <summary>The invoice registered (Command8) as a sale (type V) in the VAT section the form
+    ''' proposes (1), on a company that has no VAT section yet: the posting says that no VAT number
+    ''' came and ends without a ledger row, instead of asking for the number again and again.</summary>
+    <Fact>
+    Public Sub SenzaSezionaleIvaLaRegistrazioneSiFerma()
+        For Each t In {"partitadoppia", "IvaSezionale", "CondizioniPagamento", "progetti", "elencosedi"}
+            Dati("DELETE FROM " & t)
+        Next
+        Dati("INSERT INTO elencosedi (Città) VALUES (@p0)", "Roma")
+        Dati("INSERT INTO progetti (ID, TitoloBreve, IdSede, Chiuso, IdValutaReport) VALUES (10000001, @p0, 1, 0, 1001)", "ONG")
+        Dati("INSERT INTO CondizioniPagamento (Descrizione, NRrate) VALUES (@p0, 1)", "Rimessa diretta")
+        Dim f = Importata()
+        Azienda.Controllo(Of ComboBox)(f, "Combo4").SelectedItem = "V"
+        Scegli(f, "DCProgetti", 10000001)
+        Scegli(f, "DataPagamto", CInt(Azienda.Sql(Ditta.Db, "SELECT IDPagamento FROM CondizioniPagamento").Rows(0)(0)))
+        Azienda.Controllo(Of TextBox)(f, "Data").Text = "15/03/2024"
+        Azienda.Controllo(Of TextBox)(f, "Data_report").Text = "15/03/2024"
+        ' The summary rows' account and VAT treatment, as the grid's handler writes them.
+        Dati("UPDATE FE_Temp" & CStr(Azienda.Campo("ApriDbSede", "NomePc")) & " SET IdConto = 520, IdTraiva = 1 WHERE ImponibileImporto <> 0")
+        Dim messaggi As List(Of String)
+        Using New Threading.Timer(Sub()
+                                      Console.Error.WriteLine("ImportaFEIVA_VEN: the registration did not end")
+                                      Environment.Exit(1)
+                                  End Sub, Nothing, 120000, Threading.Timeout.Infinite)
+            messaggi = Azienda.ModaliChiuse(Sub() Azienda.Controllo(Of Button)(f, "Command8").PerformClick())
+        End Using
+        Assert.Contains("Numero IVA non assegnato: controllare sezionale e tipo IVA", messaggi)
+        Assert.Equal(0, CInt(Azienda.Sql(Ditta.Db, "SELECT COUNT(*) FROM partitadoppia").Rows(0)(0)))
+    End Sub
+
+    Private Shared Sub Scegli(f As Form, nome As String, valore As Object)
+        Dim c = Azienda.Controllo(Of ComboBox)(f, nome)
+        c.SelectedValue = valore
+        Azienda.ModaliChiuse(Sub() Azienda.Evento(c, "OnSelectionChangeCommitted", EventArgs.Empty))
+    End Sub
 End Class
