@@ -137,8 +137,8 @@ Friend Class AreeGeografiche
     Private Sub ControllaCoordinamento()
 
         ' Makes sure each main branch also has a row of its own, with idsede equal to
-        ' idsedeprincipale. The row is added only when no row exists yet for that main branch.
-        TblInput = "Select * from AreeGeografiche where idsedeprincipale = " & C_SedeP
+        ' idsedeprincipale. The row is added only when that main branch has no such row yet.
+        TblInput = "Select * from AreeGeografiche where idsedeprincipale = " & C_SedeP & " and idsede = " & C_SedeP
         With ModuliUniversali.rrcd1
 
 

@@ -30,7 +30,7 @@ Public Class SvisteVarieTests
                                                 Scegli(f, "DataSede3", 2)
                                             End Sub)
         Assert.Empty(messaggi)
-        Dim r = Azienda.Sql(Ditta.Db, "select IdAreaGeo, IdSedePrincipale, IdSede from AreeGeografiche where Descrizione = @p0", "Africa Est")
+        Dim r = Azienda.Sql(Ditta.Db, "select IdAreaGeo, IdSedePrincipale, IdSede from AreeGeografiche where Descrizione = @p0 and IdSede = 2", "Africa Est")
         Assert.Equal(1, r.Rows.Count)
         Assert.Equal({1, 1, 2}, r.Rows(0).ItemArray.Select(Function(v) CInt(v)))
     End Sub

@@ -1,0 +1,30 @@
+Imports Xunit
+
+''' <summary>
+''' Slips in the geographic areas' form (AreeGeografiche): the main branch's own row.
+''' </summary>
+Public Class SvisteAreeGeograficheTests
+    Inherits Contabilita
+    Implements IClassFixture(Of Azienda)
+
+    Public Sub New(ditta As Azienda)
+        MyBase.New(ditta)
+    End Sub
+
+    ''' <summary>An area linking the main branch Roma to the branch Nairobi (the branch's pick saves)
+    ''' also gets Roma's own row, main branch and branch both Roma (the check found the row just
+    ''' saved for Nairobi and added none).</summary>
+    <Fact>
+    Public Sub LaSedePrincipaleHaLaSuaRigaNellArea()
+        Azienda.Sql(Ditta.Db, "insert into stati (DescStato) values (@p0)", "Kenya")
+        Azienda.Sql(Ditta.Db, "update elencosedi set IdStato = (select max(IdStato) from stati)")
+        Dim f = Apri("AreeGeografiche")
+        Controllo(f, "DataArea").Text = "Africa Est"
+        Azienda.ModaliChiuse(Sub()
+                                 Scegli(f, "DataSede2", 1)
+                                 Scegli(f, "DataSede3", 2)
+                             End Sub)
+        Dim r = Azienda.Sql(Ditta.Db, "select IdSede from AreeGeografiche where Descrizione = @p0 and IdSedePrincipale = 1 order by IdSede", "Africa Est")
+        Assert.Equal({1, 2}, r.Rows.Cast(Of DataRow).Select(Function(x) CInt(x(0))))
+    End Sub
+End Class
