@@ -82,6 +82,7 @@ Errore:
         sql += vbCrLf & " from " & NomeContabilità & " AS P"
         sql += vbCrLf & " inner join progetti PR on p.idprogettorendiconto = Pr.ID "
         sql += vbCrLf & " inner join finanziatore F on pr.idfinanziatore=F.idfinanziatore "
+        If Not IsNt(C_Coord) Then sql += vbCrLf & "        INNER JOIN  AreeGeografiche ON P.IdSedeAmm = AreeGeografiche.IdSede"
         sql += vbCrLf & " WHERE     "
         sql += vbCrLf & " (P.DataTransazione BETWEEN "
 

@@ -2,7 +2,7 @@ Imports Xunit
 
 ''' <summary>
 ''' Slips in the balances form (Avvia_Bilanci): the branch balance's view, the
-''' flows by donor and the summary of the flows in euro.
+''' flows by donor, also of a coordination, and the summary of the flows in euro.
 ''' </summary>
 Public Class SvisteAvviaBilanciFlussiTests
     Inherits Contabilita
@@ -71,6 +71,27 @@ Public Class SvisteAvviaBilanciFlussiTests
         Using libro As New ClosedXML.Excel.XLWorkbook(IO.Path.Combine(cartella, "FinFlowsNairobi.xlsx"))
             Dim riga = libro.Worksheet("Resume").Column(1).CellsUsed().Single(Function(c) c.GetString() = "B.74").Address.RowNumber
             Assert.Equal(40.0, libro.Worksheet("Resume").Cell(riga + 1, 6).GetDouble())
+        End Using
+    End Sub
+
+    ''' <summary>The flows by donor (Button6) of Roma's coordination, with a project and no branch
+    ''' chosen, give the sheet of the donor of a cost of Nairobi, a branch of Roma's area (the
+    ''' donors' query named the areas' table without joining it, and the export stopped).</summary>
+    <Fact>
+    Public Sub IFlussiDiUnCoordinamentoHannoIlFoglioDelDonatore()
+        Azienda.Sql(Ditta.Db, "insert into AreeGeografiche (IdAreaGeo, Descrizione, IdSedePrincipale, IdSede) select 1, @p0, 1, IdSede from elencosedi where not exists (select 1 from AreeGeografiche)", "Africa Est")
+        Azienda.Sql(Ditta.Db, "insert into finanziatore (idFinanziatore, Finanziatore) values (71, @p0)", "Fondazione Acqua")
+        Azienda.Sql(Ditta.Db, "insert into progetti (ID, TitoloBreve, IdSede, Chiuso, IdValutaReport, IdFinanziatore) values (10000071, @p0, 2, 0, 1001, 71)", "Acqua Nairobi")
+        Spesa(70031, 10000071, 76, 50, True)
+        Dim f = Apri("Avvia_Bilanci")
+        Controllo(f, "DataInizio").Text = "01/01/2024"
+        Controllo(f, "DataFine").Text = "31/12/2024"
+        Scegli(f, "DataProgetto", 10000071)
+        Scegli(f, "DCCoord", 1)
+        Scegli(f, "DCValute", 1001)
+        Dim cartella = Salvando(Sub() Clic(f, "Button6"))
+        Using libro As New ClosedXML.Excel.XLWorkbook(IO.Path.Combine(cartella, "FinFlowsAcqua Nairobi2024.xlsx"))
+            Assert.Contains("Flows Fondazione Acqua", libro.Worksheets.Select(Function(w) w.Name))
         End Using
     End Sub
 End Class
