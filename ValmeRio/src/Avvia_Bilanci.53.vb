@@ -52,6 +52,7 @@ Partial Friend Class Avvia_Bilanci
         sql = sql + vbCrLf + " from " + NomeContabilità + " AS P"
         sql = sql + vbCrLf + " inner join progetti PR on p.idprogettorendiconto = Pr.ID "
 
+        If IsNt(C_Coord) = False Then sql = sql + vbCrLf + "        INNER JOIN  AreeGeografiche ON P.IdSedeAmm = AreeGeografiche.IdSede"
         sql = sql + vbCrLf + " WHERE     "
         ' BETWEEN includes both the start and the end date.
         sql = sql + vbCrLf + " (P.DataTransazione BETWEEN "
@@ -133,6 +134,7 @@ Partial Friend Class Avvia_Bilanci
         sql = sql + vbCrLf + " from " + NomeContabilità + " AS P"
         sql = sql + vbCrLf + " inner join Conti C  on P.idConto = C.idconto "
 
+        If IsNt(C_Coord) = False Then sql = sql + vbCrLf + "        INNER JOIN  AreeGeografiche ON P.IdSedeAmm = AreeGeografiche.IdSede"
         sql = sql + vbCrLf + " WHERE     "
         ' This correlation ties each sum to the row being updated.
         sql = sql + vbCrLf + " (ExpStatoDonor" + NomePc + ".idprogettorendiconto = P.idprogettorendiconto)"
@@ -212,6 +214,7 @@ Partial Friend Class Avvia_Bilanci
         sql = sql + vbCrLf + " from " + NomeContabilità + " AS P"
         sql = sql + vbCrLf + " inner join Conti C  on P.idConto = C.idconto "
 
+        If IsNt(C_Coord) = False Then sql = sql + vbCrLf + "        INNER JOIN  AreeGeografiche ON P.IdSedeAmm = AreeGeografiche.IdSede"
         sql = sql + vbCrLf + " WHERE     "
         sql = sql + vbCrLf + " (ExpStatoDonor" + NomePc + ".idprogettorendiconto = P.idprogettorendiconto)"
         sql = sql + vbCrLf + " AND "
@@ -285,6 +288,7 @@ Partial Friend Class Avvia_Bilanci
         sql = sql + vbCrLf + " (Select sum (AvereBLoco-DareBLoco) As Impo  "
         sql = sql + vbCrLf + " from " + NomeContabilità + " AS P"
         sql = sql + vbCrLf + " inner join Conti C  on p.idConto = c.idconto "
+        If IsNt(C_Coord) = False Then sql = sql + vbCrLf + "        INNER JOIN  AreeGeografiche ON P.IdSedeAmm = AreeGeografiche.IdSede"
         sql = sql + vbCrLf + " WHERE     "
         sql = sql + vbCrLf + " (ExpStatoDonor" + NomePc + ".idprogettorendiconto = P.idprogettorendiconto)"
         sql = sql + vbCrLf + " AND "
@@ -348,6 +352,7 @@ Partial Friend Class Avvia_Bilanci
         sql = sql + vbCrLf + " Costs = "
         sql = sql + vbCrLf + " (Select sum (DareBLoco-AvereBLoco) As Impo  "
         sql = sql + vbCrLf + " from " + NomeContabilità + " AS P"
+        If IsNt(C_Coord) = False Then sql = sql + vbCrLf + "        INNER JOIN  AreeGeografiche ON P.IdSedeAmm = AreeGeografiche.IdSede"
         sql = sql + vbCrLf + " WHERE     "
         ' The area check below still tests idprogettorendiconto, while the row match uses
         ' idprogetto.
@@ -412,6 +417,7 @@ Partial Friend Class Avvia_Bilanci
         sql = sql + vbCrLf + " (Select sum (DareBLoco-AvereBLoco) As Impo  "
         sql = sql + vbCrLf + " from " + NomeContabilità + " AS P"
         sql = sql + vbCrLf + " INNER JOIN Conti C on C.idconto = P.idconto"
+        If IsNt(C_Coord) = False Then sql = sql + vbCrLf + "        INNER JOIN  AreeGeografiche ON P.IdSedeAmm = AreeGeografiche.IdSede"
         sql = sql + vbCrLf + " WHERE     "
         sql = sql + vbCrLf + " (P.idprogettorendiconto =ExpStatoDonor" + NomePc + ".idprogettorendiconto  )"
         If Escluso Then
@@ -495,6 +501,7 @@ Partial Friend Class Avvia_Bilanci
         sql = sql + vbCrLf + " (Select sum (AvereBLoco-DareBLoco) As Impo  "
         sql = sql + vbCrLf + " from " + NomeContabilità + " AS P"
         sql = sql + vbCrLf + " INNER JOIN Conti C on C.idconto = P.idconto"
+        If IsNt(C_Coord) = False Then sql = sql + vbCrLf + "        INNER JOIN  AreeGeografiche ON P.IdSedeAmm = AreeGeografiche.IdSede"
         sql = sql + vbCrLf + " WHERE     "
         sql = sql + vbCrLf + " (P.idprogettorendiconto =ExpStatoDonor" + NomePc + ".idprogettorendiconto  )"
         If Escluso Then
@@ -576,6 +583,7 @@ Partial Friend Class Avvia_Bilanci
         sql = sql + vbCrLf + " (Select sum (AvereBLoco-DareBLoco) As Impo  "
         sql = sql + vbCrLf + " from " + NomeContabilità + " AS P"
         sql = sql + vbCrLf + " INNER JOIN Conti C on C.idconto = P.idconto"
+        If IsNt(C_Coord) = False Then sql = sql + vbCrLf + "        INNER JOIN  AreeGeografiche ON P.IdSedeAmm = AreeGeografiche.IdSede"
         sql = sql + vbCrLf + " WHERE     "
         sql = sql + vbCrLf + " (P.idprogettorendiconto =ExpStatoDonor" + NomePc + ".idprogettorendiconto  )"
         If Escluso Then
@@ -652,6 +660,7 @@ Partial Friend Class Avvia_Bilanci
         sql = sql + vbCrLf + " (Select sum (DareBLoco-AvereBLoco) As Impo  "
         sql = sql + vbCrLf + " from Partitadoppia AS P"
         sql = sql + vbCrLf + " INNER JOIN Conti C on C.idconto = P.idconto"
+        If IsNt(C_Coord) = False Then sql = sql + vbCrLf + "        INNER JOIN  AreeGeografiche ON P.IdSedeAmm = AreeGeografiche.IdSede"
         sql = sql + vbCrLf + " WHERE     "
         sql = sql + vbCrLf + " (P.idprogettorendiconto =ExpStatoDonor" + NomePc + ".idprogettorendiconto  )"
         If Escluso Then
@@ -758,6 +767,7 @@ Partial Friend Class Avvia_Bilanci
         sql = sql + vbCrLf + " DebitiDonorAp = "
         sql = sql + vbCrLf + " (Select sum (AvereBLoco-DareBLoco) As Impo  "
         sql = sql + vbCrLf + " from Partitadoppia AS P"
+        If IsNt(C_Coord) = False Then sql = sql + vbCrLf + "        INNER JOIN  AreeGeografiche ON P.IdSedeAmm = AreeGeografiche.IdSede"
         sql = sql + vbCrLf + " WHERE     "
         sql = sql + vbCrLf + " (ExpStatoDonor" + NomePc + ".idprogettorendiconto = P.idprogettorendiconto)"
         sql = sql + vbCrLf + " AND "
@@ -830,6 +840,7 @@ Partial Friend Class Avvia_Bilanci
         sql = sql + vbCrLf + " DebitiDonorChiusura = "
         sql = sql + vbCrLf + " (Select sum (AvereBLoco-DareBLoco) As Impo  "
         sql = sql + vbCrLf + " from partitadoppia AS P"
+        If IsNt(C_Coord) = False Then sql = sql + vbCrLf + "        INNER JOIN  AreeGeografiche ON P.IdSedeAmm = AreeGeografiche.IdSede"
         sql = sql + vbCrLf + " WHERE     "
         sql = sql + vbCrLf + " (ExpStatoDonor" + NomePc + ".idprogettorendiconto = P.idprogettorendiconto)"
         sql = sql + vbCrLf + " AND "

@@ -2,7 +2,8 @@ Imports Xunit
 
 ''' <summary>
 ''' Slips in the balances form (Avvia_Bilanci): the branch balance's view, the
-''' flows by donor, also of a coordination, and the summary of the flows in euro.
+''' flows by donor and the donors' flows, also of a coordination, and the summary of the
+''' flows in euro.
 ''' </summary>
 Public Class SvisteAvviaBilanciFlussiTests
     Inherits Contabilita
@@ -92,6 +93,30 @@ Public Class SvisteAvviaBilanciFlussiTests
         Dim cartella = Salvando(Sub() Clic(f, "Button6"))
         Using libro As New ClosedXML.Excel.XLWorkbook(IO.Path.Combine(cartella, "FinFlowsAcqua Nairobi2024.xlsx"))
             Assert.Contains("Flows Fondazione Acqua", libro.Worksheets.Select(Function(w) w.Name))
+        End Using
+    End Sub
+
+    ''' <summary>The donors' flows (Button7) of Roma's coordination, with a project and no branch
+    ''' chosen, list the project of a cost of 60 of Nairobi, a branch of Roma's area, with its
+    ''' donor and its expenditures (every statement named the areas' table without joining it, and
+    ''' the sheet came out empty).</summary>
+    <Fact>
+    Public Sub IFlussiDeiDonatoriDiUnCoordinamentoHannoLeSpese()
+        Azienda.Sql(Ditta.Db, "insert into AreeGeografiche (IdAreaGeo, Descrizione, IdSedePrincipale, IdSede) select 1, @p0, 1, IdSede from elencosedi where not exists (select 1 from AreeGeografiche)", "Africa Est")
+        Azienda.Sql(Ditta.Db, "insert into finanziatore (idFinanziatore, Finanziatore) values (72, @p0)", "Fondazione Scuole")
+        Azienda.Sql(Ditta.Db, "insert into progetti (ID, TitoloBreve, IdSede, Chiuso, IdValutaReport, IdFinanziatore) values (10000072, @p0, 2, 0, 1001, 72)", "Scuole Nairobi")
+        Spesa(70041, 10000072, 77, 60, True)
+        Dim f = Apri("Avvia_Bilanci")
+        Controllo(f, "DataInizio").Text = "01/01/2024"
+        Controllo(f, "DataFine").Text = "31/12/2024"
+        Scegli(f, "DataProgetto", 10000072)
+        Scegli(f, "DCCoord", 1)
+        Dim messaggi As New List(Of String)
+        Dim cartella = Salvando(Sub() messaggi = Clic(f, "Button7"))
+        Assert.Empty(messaggi)
+        Using libro As New ClosedXML.Excel.XLWorkbook(IO.Path.Combine(cartella, "FinFlowsScuole Nairobi.xlsx"))
+            Dim foglio = libro.Worksheet("ExpAudit")
+            Assert.Equal({"Fondazione Scuole", "Scuole Nairobi", "60"}, {foglio.Cell("A5").GetString(), foglio.Cell("B5").GetString(), foglio.Cell("F5").GetString()})
         End Using
     End Sub
 End Class
