@@ -70,6 +70,7 @@ Partial Friend Class Avvia_Bilanci
         sSQL = sSQL & vbCrLf & " INNER JOIN valute ON P.IDvaluta = valute.id "
         sSQL = sSQL & vbCrLf & " INNER JOIN Conti ON P.IDConto =Conti.idConto "
         sSQL = sSQL & vbCrLf & " LEFT JOIN Contatti ON P.IDContatto =Contatti.IDContatto "
+        If Not IsNt(C_Coord) Then sSQL = sSQL & vbCrLf & "        INNER JOIN  AreeGeografiche ON P.IdSedeAmm = AreeGeografiche.IdSede"
         sSQL = sSQL & vbCrLf & " WHERE "
         sSQL = sSQL & vbCrLf & " (gruppicoge.idmacro between 1 and 6)   "
         sSQL = sSQL & vbCrLf & "  and  "
@@ -228,6 +229,7 @@ ErrHandler:
         ' matching transaction line appears once per row.
         sSQL = sSQL & vbCrLf & " LEFT JOIN IVATrattamento ON P.TraIva =IvaTrattamento.IdAutoNumber "
         sSQL = sSQL & vbCrLf & " LEFT JOIN IvaTipoTrattamento ON IvaTrattamento.Tipo = IvaTipoTrattamento.Tipo"
+        If Not IsNt(C_Coord) Then sSQL = sSQL & vbCrLf & "        INNER JOIN  AreeGeografiche ON P.IdSedeAmm = AreeGeografiche.IdSede"
         sSQL = sSQL & vbCrLf & " WHERE "
         sSQL = sSQL & vbCrLf & " (gruppicoge.idmacro between 1 and 6)   "
         sSQL = sSQL & vbCrLf & "  and  "

@@ -3,7 +3,7 @@ Imports Xunit
 
 ''' <summary>
 ''' Slips in the balances of Avvia_Bilanci: the trial balance's view, the project
-''' balance of one office and the start date's Enter key.
+''' balance of one office, the detail views of a coordination and the start date's Enter key.
 ''' </summary>
 Public Class SvisteAvviaBilanciVisteEDateTests
     Inherits Contabilita
@@ -62,5 +62,26 @@ Public Class SvisteAvviaBilanciVisteEDateTests
         inizio.Text = "01/01/2024"
         Azienda.ModaliChiuse(Sub() Azienda.Evento(inizio, "OnKeyPress", New KeyPressEventArgs(ChrW(13))))
         Assert.Equal("01/01/2024", inizio.Text)
+    End Sub
+
+    ''' <summary>Detail in currency (Command89) of Roma's coordination, with a project and no office
+    ''' chosen: the views EstrazioneDettaglioProgettoCompl and EstrazioneDettaglioStampa are made
+    ''' and hold the cost of Nairobi, a branch of Roma's area (their filter named the areas' table
+    ''' without joining it, and no view was left).</summary>
+    <Fact>
+    Public Sub IlDettaglioDiUnCoordinamentoHaLeSueViste()
+        Azienda.Sql(Ditta.Db, "insert into AreeGeografiche (IdAreaGeo, Descrizione, IdSedePrincipale, IdSede) select 1, @p0, 1, IdSede from elencosedi where not exists (select 1 from AreeGeografiche)", "Africa Est")
+        Azienda.Sql(Ditta.Db, "insert into gruppicoge (IDGruppo, IdGruppi, Gruppi, category, IDMacro) values (7201, 'E.72', @p0, '4', 4)", "Spese 72")
+        Spesa(7201, 7201, 7201, 10000002, 2, 90)
+        Dim f = Apri("Avvia_Bilanci")
+        Controllo(f, "DataInizio").Text = "01/01/2024"
+        Controllo(f, "DataFine").Text = "31/12/2024"
+        Scegli(f, "DataProgetto", 10000002)
+        Scegli(f, "DCCoord", 1)
+        Scegli(f, "DCValute", 1001)
+        Assert.Empty(Clic(f, "Command89"))
+        For Each vista In {"EstrazioneDettaglioProgettoCompl", "EstrazioneDettaglioStampa"}
+            Assert.Equal(1, CInt(Azienda.Sql(Ditta.Db, "select count(*) from " & vista & " where Description = 'Spesa 7201'").Rows(0)(0)))
+        Next
     End Sub
 End Class
