@@ -186,7 +186,7 @@ Friend Class AreeGeografiche
         If IsNt(DataArea.Text) Then Exit Sub
         ' Quotes are doubled so that a description such as "Val d'Aosta" stays one SQL string.
         ' Only when the description is new does the area get a fresh id of Max + 1 (for example, 7
-        ' becomes 8). Otherwise C_Area keeps its current value.
+        ' becomes 8). Otherwise C_Area takes the id of the area that has the description.
         TblInput = "Select * from AreeGeografiche where Descrizione = '" & Replace(Trim(DataArea.Text), "'", "''") & "'"
         rrcd1.Open(TblInput, ModuliUniversali.cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         If rrcd1.EOF Then
@@ -201,6 +201,8 @@ Friend Class AreeGeografiche
                 C_Area = C_Area + 1
             End If
 
+        Else
+            C_Area = Val(rrcd1.Fields("idareageo").Value & "")
         End If
         rrcd1.Close()
 

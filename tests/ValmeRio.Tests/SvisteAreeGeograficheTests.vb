@@ -1,7 +1,8 @@
 Imports Xunit
 
 ''' <summary>
-''' Slips in the geographic areas' form (AreeGeografiche): the main branch's own row.
+''' Slips in the geographic areas' form (AreeGeografiche): the main branch's own row and the id of
+''' an area typed by its name.
 ''' </summary>
 Public Class SvisteAreeGeograficheTests
     Inherits Contabilita
@@ -26,5 +27,21 @@ Public Class SvisteAreeGeograficheTests
                              End Sub)
         Dim r = Azienda.Sql(Ditta.Db, "select IdSede from AreeGeografiche where Descrizione = @p0 and IdSedePrincipale = 1 order by IdSede", "Africa Est")
         Assert.Equal({1, 2}, r.Rows.Cast(Of DataRow).Select(Function(x) CInt(x(0))))
+    End Sub
+
+    ''' <summary>The name of an area already saved (Africa Ovest, id 5) typed, not picked from the
+    ''' list, and the offices picked: the new link takes that area's id, 5 (it took 0).</summary>
+    <Fact>
+    Public Sub UnAreaGiaSalvataScrittaPerNomeTieneIlSuoNumero()
+        Azienda.Sql(Ditta.Db, "insert into stati (DescStato) values (@p0)", "Kenya")
+        Azienda.Sql(Ditta.Db, "update elencosedi set IdStato = (select max(IdStato) from stati)")
+        Azienda.Sql(Ditta.Db, "insert into AreeGeografiche (IdAreaGeo, Descrizione, IdSedePrincipale, IdSede) values (5, @p0, 2, 2)", "Africa Ovest")
+        Dim f = Apri("AreeGeografiche")
+        Controllo(f, "DataArea").Text = "Africa Ovest"
+        Azienda.ModaliChiuse(Sub()
+                                 Scegli(f, "DataSede2", 2)
+                                 Scegli(f, "DataSede3", 1)
+                             End Sub)
+        Assert.Equal(5, CInt(Azienda.Sql(Ditta.Db, "select IdAreaGeo from AreeGeografiche where IdSedePrincipale = 2 and IdSede = 1").Rows(0)(0)))
     End Sub
 End Class
