@@ -136,7 +136,7 @@ Friend Class About
         On Error Resume Next
         '------------------------------------------------------------------------------------------------------------------------------------
         '1.4 aggiunto if per verificare se tabella abilitazioneaccessi è vuota
-        If rrcd1.EOF Then
+        If rrcd1.State = ObjectStateEnum.adStateOpen AndAlso rrcd1.EOF Then
             'vuota
             AbilitazioneUtente.Amministratore = True
             AbilitazioneUtente.AB_Inserisci = True
