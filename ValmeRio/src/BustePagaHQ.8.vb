@@ -233,6 +233,7 @@ Partial Friend Class BustePagaHQ
                 sql = sql & vbCrLf & "IdTipoAnagrafica = 4 OR IdTipoAnagrafica = 5 OR IdTipoAnagrafica = 19 OR IdTipoAnagrafica = 20"
             End If
             sql = sql & vbCrLf & "ORDER BY NomeSocietà + ' ' + Badge"
+            CaricaCB2(BPNDipendente, sql, "nomesocietà", "idcontatto")
             BPNDipendente.Text = CaricaValore("contatti", _
                               "NomeSocietà + ' ' + Badge", "idcontatto", _
                                C_Contatto)

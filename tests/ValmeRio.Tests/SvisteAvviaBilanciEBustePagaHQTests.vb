@@ -4,7 +4,7 @@ Imports Xunit
 ''' <summary>
 ''' Slips in the trial balances (Avvia_Bilanci): the headings of the project trial
 ''' balance and the subtotals of the expense detail in euro; and in the HQ payslip (BustePagaHQ): a
-''' reference typed on a line.
+''' reference typed on a line, the employees' list of F9.
 ''' </summary>
 Public Class SvisteAvviaBilanciEBustePagaHQTests
     Inherits Contabilita
@@ -81,5 +81,17 @@ Public Class SvisteAvviaBilanciEBustePagaHQTests
         g.Rows(0).Cells("Ref_Nr").Value = "007"
         Azienda.ModaliChiuse(Sub() Azienda.Evento(g, "OnCellEndEdit", New DataGridViewCellEventArgs(g.Columns("Ref_Nr").Index, 0)))
         Assert.Equal("007", CStr(Azienda.Sql(Ditta.Db, "select Ref_Nr from " & tabella).Rows(0)(0)))
+    End Sub
+
+    ''' <summary>BustePagaHQ: F9 in the employee combo loads the employees again, one added after the
+    ''' form opened among them (the list was built and left unused).</summary>
+    <Fact>
+    Public Sub F9SulDipendenteCaricaLElencoDeiDipendenti()
+        Dim f = Apri("BustePagaHQ")
+        Azienda.Sql(Ditta.Db, "insert into contatti (IdContatto, NomeSocietà, Badge, IdTipoAnagrafica) values (91, @p0, 'D91', 4)", "Luca Verdi")
+        CType(Controllo(f, "CheckLoco"), CheckBox).Checked = False
+        Dim dipendente = CType(Controllo(f, "BPNDipendente"), ComboBox)
+        Azienda.ModaliChiuse(Sub() Azienda.Evento(dipendente, "OnKeyUp", New KeyEventArgs(Keys.F9)))
+        Assert.Contains("Luca Verdi D91", dipendente.Items.Cast(Of Object).Select(Function(i) dipendente.GetItemText(i)))
     End Sub
 End Class
