@@ -22,10 +22,10 @@ Partial Module AgenziaDelleEntrateDati
 
 
         ' The extra e-invoicing tables load only on the first run, and the step is marked done
-        ' before they are loaded.
+        ' once they are loaded.
         If Not ModUpdateDb.F_EseguitaSP("AltreTabelleFatturaEl") Then
-            ModUpdateDb.F_EseguoSP("AltreTabelleFatturaEl")
             AltreTabelleFatturaEl()
+            ModUpdateDb.F_EseguoSP("AltreTabelleFatturaEl")
         End If
 
 

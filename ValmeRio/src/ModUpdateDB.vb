@@ -47,8 +47,8 @@ Partial Module ModUpdateDb
         End If
 
         If Not F_EseguitaSP("AltreTabelleFatturaEl") Then
-            Call F_EseguoSP("AltreTabelleFatturaEl")
             AltreTabelleFatturaEl()
+            Call F_EseguoSP("AltreTabelleFatturaEl")
         End If
 
         IdSedeGlobal()
