@@ -85,6 +85,14 @@ Partial Module CalcolaScadenze
                 Giorno3 = 0
             End If
             rstTemp.Close()
+        Else
+            mese1 = 0
+            mese2 = 0
+            mese3 = 0
+            Giorno = 0
+            Giorno1 = 0
+            Giorno2 = 0
+            Giorno3 = 0
         End If
         ' Rebuilding the date drops any time part of the emission date.
         DataPagamento = DateSerial(Year(DataEmissione), Month(DataEmissione), Day(DataEmissione))

@@ -76,4 +76,20 @@ Public Class SvisteCalcolaScadenzeCreditiDebitiTests
         Dim t = Azienda.Sql(db, "select Mese, Anno, ClientiIncassi from ScadenzeMensili")
         Assert.Equal({"5/2024:250"}, t.Rows.Cast(Of DataRow).Select(Function(r) r(0) & "/" & r(1) & ":" & CDec(r(2)).ToString("0.##", Globalization.CultureInfo.InvariantCulture)))
     End Sub
+
+    ''' <summary>A debt of 10/03/2024 recomputed (RiCalcola_scadenza) on 30-day terms without a
+    ''' due-day rule, right after a due date on 30-day terms due on the 20th: the debt is due
+    ''' 10/04/2024 (the 20th of the earlier terms was kept, giving 20/04/2024).</summary>
+    <Fact>
+    Public Sub SenzaDecorrenzaLaScadenzaNonPrendeIlGiornoDiPrima()
+        Dim db = Ditta.Db
+        Azienda.Sql(db, "insert into CondizioniPagamentoDecorrenza (Descrizione, GiornoScadenza, GiornoScadenza1, GiornoScadenza2, GiornoScadenza3, mese1, mese2, mese3) values (@p0, 20, 0, 0, 0, 0, 0, 0)", "Il 20")
+        Azienda.Sql(db, "insert into CondizioniPagamento (Descrizione, NRrate, IDDecorrenza, Scadenza1) values (@p0, '1', (select max(IDDecorrenza) from CondizioniPagamentoDecorrenza), 30)", "30 gg il 20")
+        Azienda.Sql(db, "insert into CondizioniPagamento (Descrizione, NRrate, Scadenza1) values (@p0, '1', 30)", "30 gg")
+        Dim termini = Function(d As String) Azienda.Sql(db, "select IDPagamento from CondizioniPagamento where Descrizione = @p0", d).Rows(0)(0)
+        Azienda.Campo("CalcolaScadenze", "NomeTabellaPagamento") = "fornitoriPagamenti"
+        Azienda.Chiama("CalcolaScadenze", "CalcolaData_scadenza", New Date(2024, 3, 10), termini("30 gg il 20"), 1)
+        Azienda.ModaliChiuse(Sub() Azienda.Chiama("CalcolaScadenze", "RiCalcola_scadenza", 7004, 100, 7004, New Date(2024, 3, 10), termini("30 gg")))
+        Assert.Equal(New Date(2024, 4, 10), CDate(Azienda.Sql(db, "select DataPagamento from FornitoriPagamenti where IdDebito = 7004").Rows(0)(0)))
+    End Sub
 End Class
