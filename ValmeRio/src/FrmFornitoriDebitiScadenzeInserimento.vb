@@ -38,7 +38,8 @@ Friend Class FrmFornitoriDebitiScadenzeInserimento
         End If
         ' The grouping is by transaction and supplier, so at most one row comes back. No row means
         ' nothing is registered yet, and the residual is the whole payment.
-        TblInput3 = "SELECT SUM(ImportoPagato) as Totale_Registrato, SUM(ImportoPagamento) as Pagamento"
+        ' The instalment being edited (Id_Pagamento) counts as not yet registered.
+        TblInput3 = "SELECT SUM(case when id = " & Id_Pagamento & " then 0 else ImportoPagato end) as Totale_Registrato, SUM(ImportoPagamento) as Pagamento"
         TblInput3 = TblInput3 & " From FornitoriPagamenti"
         TblInput3 = TblInput3 & " Where idtransazione = " & C_transazione
         TblInput3 = TblInput3 & " and idFornitore = " & C_fornitore
@@ -520,15 +521,13 @@ Salta:
                     ImportoRataPagato.Text = FormatNumber(DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("Saldo").Value, 2)
                 End If
             Else
-                ' The row already belongs to this transaction. Its paid amount is zeroed in the
-                ' database at once, before any confirmation, so the totals show it as unallocated
-                ' while it is edited.
-                TblInput3 = "update FornitoriPagamenti set ImportoPagato = 0 " & " Where id = " & Id_Pagamento
-                EseguiSqlComm(TblInput3)
+                ' The row already belongs to this transaction. Id_Pagamento keeps its id, so the
+                ' totals leave its paid amount out and show it as unallocated while it is edited;
+                ' the table keeps it until Salvataggio writes the new amount.
                 Calcola_totali()
                 If IsNt(DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("Saldo").Value + DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("ImportoPagato").Value + 0) = False Then
-                    ' The grid still shows the values from before the zeroing, so Saldo +
-                    ' ImportoPagato is the full instalment. For example, 300 + 200 proposes 500.
+                    ' The grid shows the stored values, so Saldo + ImportoPagato is the full
+                    ' instalment. For example, 300 + 200 proposes 500.
                     ImportoRataPagato.Text = FormatNumber(DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("Saldo").Value + DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("ImportoPagato").Value + 0, 2)
                 End If
             End If

@@ -1,8 +1,11 @@
+Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
 ''' Slips in the schedules of the customers' credits and the suppliers' debts
-''' (CalcolaScadenze), rebuilt for one contact as the schedule screens rebuild them.
+''' (CalcolaScadenze), rebuilt for one contact as the schedule screens rebuild them, and in the
+''' screen that allocates a supplier's payment to its instalments
+''' (FrmFornitoriDebitiScadenzeInserimento).
 ''' </summary>
 Public Class SvisteCalcolaScadenzeCreditiDebitiTests
     Inherits Contabilita
@@ -91,5 +94,28 @@ Public Class SvisteCalcolaScadenzeCreditiDebitiTests
         Azienda.Chiama("CalcolaScadenze", "CalcolaData_scadenza", New Date(2024, 3, 10), termini("30 gg il 20"), 1)
         Azienda.ModaliChiuse(Sub() Azienda.Chiama("CalcolaScadenze", "RiCalcola_scadenza", 7004, 100, 7004, New Date(2024, 3, 10), termini("30 gg")))
         Assert.Equal(New Date(2024, 4, 10), CDate(Azienda.Sql(db, "select DataPagamento from FornitoriPagamenti where IdDebito = 7004").Rows(0)(0)))
+    End Sub
+
+    ''' <summary>A payment of 500 of which 300 is already allocated to a supplier's instalment of
+    ''' 300, shown again in the allocation screen and that instalment picked, with no new amount
+    ''' yet: the instalment keeps its 300 paid, while the screen counts it as open, 500 left
+    ''' (picking it zeroed it in the table at once, lost if the user moved on).</summary>
+    <Fact>
+    Public Sub MostrareUnaRataGiaPagataNonNeAzzeraIlPagato()
+        Dim db = Ditta.Db
+        Azienda.Sql(db, "insert into contatti (IdContatto, NomeSocietà, IdTipoAnagrafica) values (7005, @p0, 1)", "Fornitore 7005")
+        Azienda.Sql(db, "insert into partitadoppia (NumeroTransazione, IdSede, DataTransazione, DataReport, IDConto, IDContatto, IdProgetto, idprogettorendiconto, IdValuta, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi, Description) values (7005, 1, @p0, @p0, 100, 7005, 10000001, 10000001, 1001, 0, 500, 0, 500, @p1)", New Date(2024, 3, 10), "Pagamento 7005")
+        Dim transazione = Azienda.Sql(db, "select IDTransazione from partitadoppia where NumeroTransazione = 7005").Rows(0)(0)
+        Azienda.Sql(db, "insert into FornitoriDebiti (IDFornitore, Descrizione, ImportoDebito) values (7005, @p0, 300)", "Fattura 7005")
+        Azienda.Sql(db, "insert into FornitoriPagamenti (IdDebito, IdFornitore, idTransazione, NRrate, RataNr, IdData, DataPagamento, ImportoPagamento, ImportoPagato) values ((select max(IdDebito) from FornitoriDebiti), 7005, @p0, 1, 1, @p1, @p1, 300, 300)", transazione, New Date(2024, 3, 1))
+        Dim movimento = Azienda.Campo("ModuliUniversali", "rrcd8")
+        If CInt(CallByName(movimento, "State", CallType.Get)) <> 0 Then CallByName(movimento, "Close", CallType.Method)
+        CallByName(movimento, "Open", CallType.Method, "select P.*, C.NomeSocietà from partitadoppia P inner join contatti C on C.IdContatto = P.IDContatto where P.NumeroTransazione = 7005", Azienda.Campo("ModuliUniversali", "cn"), 1, 2)
+        Dim f = Apri("FrmFornitoriDebitiScadenzeInserimento")
+        Dim griglia = CType(Controllo(f, "DataGrid2"), DataGridView)
+        griglia.CurrentCell = griglia.Rows(0).Cells(5)
+        Azienda.Evento(griglia, "OnDoubleClick", EventArgs.Empty)
+        Assert.Equal("500,00", Controllo(f, "ResiduoPagato").Text)
+        Assert.Equal(300D, CDec(Azienda.Sql(db, "select ImportoPagato from FornitoriPagamenti where IdFornitore = 7005").Rows(0)(0)))
     End Sub
 End Class
