@@ -92,12 +92,11 @@ EnterLoc:
 
     Private Sub Ridimensiona()
         Call Apri_Cs()
-        ' Must run before the comparison delete, because NULL > '0' is unknown, so NOT of it never
+        ' Must run before the comparison delete, because NULL > '' is unknown, so NOT of it never
         ' matches and NULL rows would survive that statement.
         cn.Execute("delete from ZoneGeografiche where descrizione is null")
-        ' Deletes every description that does not sort after '0' under the database collation:
-        ' empty strings, blanks, and any text sorting at or before '0'.
-        cn.Execute("delete from ZoneGeografiche where not descrizione > '0'")
+        ' Deletes every description that does not sort after '': empty strings and blanks.
+        cn.Execute("delete from ZoneGeografiche where not descrizione > ''")
         Dim progetti As DataTable = New DataTable()
         Command = cs.CreateCommand()
         Command.CommandText = "Select * from ZoneGeografiche order by descrizione"

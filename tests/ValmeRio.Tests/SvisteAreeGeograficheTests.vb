@@ -1,8 +1,8 @@
 Imports Xunit
 
 ''' <summary>
-''' Slips in the geographic areas' form (AreeGeografiche): the main branch's own row and the id of
-''' an area typed by its name.
+''' Slips in the geographic areas' forms (AreeGeografiche, Frm_ZoneGeo): the main branch's own row,
+''' the id of an area typed by its name, and the zones that the list keeps.
 ''' </summary>
 Public Class SvisteAreeGeograficheTests
     Inherits Contabilita
@@ -43,5 +43,17 @@ Public Class SvisteAreeGeograficheTests
                                  Scegli(f, "DataSede3", 1)
                              End Sub)
         Assert.Equal(5, CInt(Azienda.Sql(Ditta.Db, "select IdAreaGeo from AreeGeografiche where IdSedePrincipale = 2 and IdSede = 1").Rows(0)(0)))
+    End Sub
+
+    ''' <summary>The list of geographic zones (Frm_ZoneGeo) opened with a stored zone "(Nord) Kenya"
+    ''' and an empty one: only the empty one is purged (every description sorting before "0", such as
+    ''' one starting with a bracket, was deleted too).</summary>
+    <Fact>
+    Public Sub UnaZonaCheIniziaConUnaParentesiRestaInElenco()
+        Azienda.Sql(Ditta.Db, "insert into ZoneGeografiche (Descrizione) values (@p0)", "(Nord) Kenya")
+        Azienda.Sql(Ditta.Db, "insert into ZoneGeografiche (Descrizione) values (@p0)", "")
+        Apri("Frm_ZoneGeo")
+        Dim zone = Azienda.Sql(Ditta.Db, "select Descrizione from ZoneGeografiche")
+        Assert.Equal({"(Nord) Kenya"}, zone.Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))))
     End Sub
 End Class
