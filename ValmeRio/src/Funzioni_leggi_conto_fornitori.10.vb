@@ -323,7 +323,7 @@ Partial Module Funzioni_leggi_conto_fornitori
         On Error Resume Next
 
         Dim rs As New ADODB.Recordset
-        sql = "SELECT IdConto1 FROM TabellaContiUtili where id =105"
+        sql = "SELECT IdConto1 FROM TabellaContiUtili where id =106"
         rs.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If Not IsDBNull(rs!IdConto1) Then
             F_PdCPrestitoStaf = rs!IdConto1

@@ -3,7 +3,7 @@ Imports Xunit
 ''' <summary>
 ''' Slips in the shared reading functions (Funzioni_base, Funzioni_leggi_conto_fornitori):
 ''' the supplier name that the payment jobs put in a description, the compensation account of the
-''' transfers' settings, and the zero-padding of a number longer than its width.
+''' transfers' settings, the staff-loan account of the closings' settings, and the zero-padding of a number longer than its width.
 ''' </summary>
 Public Class SvisteFunzioniBaseELeggiContoTests
     Inherits Contabilita
@@ -35,6 +35,18 @@ Public Class SvisteFunzioniBaseELeggiContoTests
         Finally
             Azienda.Sql(Ditta.Db, "update TabellaContiUtiliTransfersHq set IDConto = 220 where id = 7")
         End Try
+    End Sub
+
+    ''' <summary>The staff-loan account (row 106 of TabellaContiUtili, "Prestito di personale a
+    ''' progetti") set to 399001 and the expenses to allocate (row 105) to 1496001: F_PdCPrestitoStaf
+    ''' gives 399001 (it read row 105 and gave the expenses' account).</summary>
+    <Fact>
+    Public Sub IlContoPrestitoDiPersonaleLeggeLaSuaRiga()
+        For Each riga In {New Object() {105, "Spese da allocare", 1496001}, New Object() {106, "Prestito di personale a progetti", 399001}}
+            Azienda.Sql(Ditta.Db, "delete from TabellaContiUtili where id = @p0", riga(0))
+            Azienda.Sql(Ditta.Db, "insert into TabellaContiUtili (id, Description, IdConto, IdConto1) values (@p0, @p1, 0, @p2)", riga(0), riga(1), riga(2))
+        Next
+        Assert.Equal(399001.0, CDbl(Azienda.Chiama("Funzioni_leggi_conto_fornitori", "F_PdCPrestitoStaf")))
     End Sub
 
     ''' <summary>FormatIntZero of 12345 on 3 digits gives "123", cut as the code says (the cut value
