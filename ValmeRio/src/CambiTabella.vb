@@ -164,6 +164,7 @@ Friend Class CambiTabella
     Private Sub Command3_Click(ByVal eventSender As Object, ByVal eventArgs As System.EventArgs) Handles Command3.Click
 
         If IsNt(DataGrid1.Rows.Count) Then Exit Sub
+        PosDgv1 = DataGrid1.CurrentRow.Index
 
 
         Dim nt As Boolean

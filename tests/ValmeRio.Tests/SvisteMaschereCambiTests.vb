@@ -3,7 +3,8 @@ Imports Xunit
 
 ''' <summary>
 ''' Slips in the exchange-rate forms: the import of the InforEuro sheet, the direct
-''' rates by project and the application of the rates to a project's report.
+''' rates by project, the application of the rates to a project's report and a project's rates
+''' table.
 ''' </summary>
 Public Class SvisteMaschereCambiTests
     Inherits Contabilita
@@ -64,5 +65,26 @@ Public Class SvisteMaschereCambiTests
             Azienda.Campo("VariabiliComuni", "Id_Progetto") = 0.0
             Azienda.Sql(Ditta.Db, "update progetti set IdWhat = @p0, UseDReport = @p1 where ID = 10000002", prima(0), prima(1))
         End Try
+    End Sub
+
+    ''' <summary>A project's rates table (CambiTabella) on the Nairobi project with a KES rate for
+    ''' March and one for April, the April row clicked and Delete (Command3) answered Yes: April's
+    ''' rate is deleted and March's stays (the first row's rate was deleted instead).</summary>
+    <Fact>
+    Public Sub LaTabellaCambiCancellaLaRigaCliccata()
+        Azienda.Sql(Ditta.Db, "delete from cambi where IdProgetto = 10000002")
+        For Each mese In {3, 4}
+            Azienda.Sql(Ditta.Db, "insert into cambi (IdValuta, Inizio, Fine, Tasso, IdProgetto, IdSede, TassoCalcolato) values (1002, @p0, @p1, @p2, 10000002, 2, 0)", New Date(2024, mese, 1), New Date(2024, mese, Date.DaysInMonth(2024, mese)), 130 + mese)
+        Next
+        Azienda.Campo("VariabiliComuni", "Id_Progetto") = 10000002.0
+        Try
+            Dim f = Apri("CambiTabella")
+            Dim g = CType(Controllo(f, "DataGrid1"), DataGridView)
+            g.CurrentCell = g.Rows(1).Cells(2)
+            BudgetCambiTxtTests.Dialoghi(Sub() CType(Controllo(f, "Command3"), Button).PerformClick(), {}, DialogResult.Yes)
+        Finally
+            Azienda.Campo("VariabiliComuni", "Id_Progetto") = 0.0
+        End Try
+        Assert.Equal({133.0}, Azienda.Sql(Ditta.Db, "select Tasso from cambi where IdProgetto = 10000002").Rows.Cast(Of DataRow).Select(Function(r) CDbl(r(0))))
     End Sub
 End Class
