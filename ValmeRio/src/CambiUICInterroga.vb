@@ -134,12 +134,12 @@ Friend Class CambiUICInterroga
             End If
             ' This filter keeps only duplicate starts and overlaps. End-date duplicates, wrong end
             ' dates and missing rates are flagged in the columns but not selected here.
-            sql = sql & vbNewLine & " (SELECT Count(inizio) FROM CambiUic CIE Where Isovaluta=CambiUic.Isovaluta and Inizio=CambiUic.Inizio) > 1"
+            sql = sql & vbNewLine & " ((SELECT Count(inizio) FROM CambiUic CIE Where Isovaluta=CambiUic.Isovaluta and Inizio=CambiUic.Inizio) > 1"
             sql = sql & vbNewLine & " OR"
 
             sql = sql & vbNewLine & " (SELECT MAX(Fine)  From  cambiUIC AS CD1   "
             sql = sql & vbNewLine & "    Where (Inizio <  cambiUIC.Inizio)  And (isoValuta =  cambiUIC.isoValuta))"
-            sql = sql & vbNewLine & "  >= cambiUIC.Inizio AND NOT  (Day(Inizio) =31)"
+            sql = sql & vbNewLine & "  >= cambiUIC.Inizio AND NOT  (Day(Inizio) =31))"
         End If
 
         ' Sorting by currency and start keeps doubled periods next to each other.

@@ -5,8 +5,8 @@ Imports Xunit
 
 ''' <summary>
 ''' Slips in the SEPA credit-transfer file of a payment batch (Tr_PagamentoItalia, as
-''' PagamentiEmissione2 writes it) and in the headers of the UIC rates' query (CambiUICInterroga),
-''' on the company of Contabilita with a company record and a supplier.
+''' PagamentiEmissione2 writes it) and in the headers and the error check of the UIC rates' query
+''' (CambiUICInterroga), on the company of Contabilita with a company record and a supplier.
 ''' </summary>
 Public Class SvisteSepaCambiUicTests
     Inherits Contabilita
@@ -77,5 +77,20 @@ Public Class SvisteSepaCambiUicTests
         Finally
             Azienda.Campo("ModuleTraduzioni", "Id_LinguaClient") = lingua
         End Try
+    End Sub
+
+    ''' <summary>The UIC rates' query with KES chosen and the error check ticked, KES having two
+    ''' rates from 1 March and USD a period overlapping its March: only the two KES rows are listed
+    ''' (the USD overlap was listed too, whatever the currency chosen).</summary>
+    <Fact>
+    Public Sub IlControlloDeiCambiUicTieneLaValutaScelta()
+        Azienda.Sql(Ditta.Db, "delete from CambiUic")
+        For Each r In {New Object() {"KES", 1, 31, 130}, New Object() {"KES", 1, 31, 131}, New Object() {"USD", 1, 31, 0.9}, New Object() {"USD", 15, 14, 0.91}}
+            Azienda.Sql(Ditta.Db, "insert into CambiUic (IsoValuta, Inizio, Fine, Tasso) values (@p0, @p1, @p2, @p3)", r(0), New Date(2024, 3, CInt(r(1))), New Date(2024, If(CInt(r(1)) = 1, 3, 4), CInt(r(2))), r(3))
+        Next
+        Dim f = Apri("CambiUICInterroga")
+        Scegli(f, "DCValute", "KES")
+        Azienda.ModaliChiuse(Sub() CType(Controllo(f, "CheckErr"), CheckBox).Checked = True)
+        Assert.Equal({"KES", "KES"}, CType(Controllo(f, "DataGrid1"), DataGridView).Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("IsoValuta").Value)))
     End Sub
 End Class
