@@ -140,13 +140,13 @@ Friend Class CambiUnInterroga
             Else
                 sql = sql & vbCrLf & " and "
             End If
-            sql = sql & vbCrLf & " (SELECT Count(inizio) FROM CambiUN CIE Where Isovaluta=CambiUN.Isovaluta and Inizio=CambiUN.Inizio) > 1"
+            sql = sql & vbCrLf & " ((SELECT Count(inizio) FROM CambiUN CIE Where Isovaluta=CambiUN.Isovaluta and Inizio=CambiUN.Inizio) > 1"
             sql = sql & vbCrLf & " OR"
             sql = sql & vbCrLf & " (SELECT MAX(Fine)  From  cambiUN AS CD1   "
             sql = sql & vbCrLf & "    Where (Inizio <  cambiUN.Inizio)  And (isoValuta =  cambiUN.isoValuta))"
             ' AND binds tighter than OR, so the year condition applies only to the overlap test
             ' and not to the duplicate-start test.
-            sql = sql & vbCrLf & "  >= cambiUN.Inizio" & " AND Year(cambiUN.inizio) > 2017"
+            sql = sql & vbCrLf & "  >= cambiUN.Inizio" & " AND Year(cambiUN.inizio) > 2017)"
         End If
         sql = sql & vbCrLf & "  ORDER BY isoValuta,Inizio,Fine, ID"
         Apri_Cs()

@@ -3,8 +3,8 @@ Imports Xunit
 
 ''' <summary>
 ''' Slips in the exchange-rate forms: the import of the InforEuro sheet, the direct
-''' rates by project, the application of the rates to a project's report and a project's rates
-''' table.
+''' rates by project, the application of the rates to a project's report, a project's rates
+''' table and the query of the UN rates.
 ''' </summary>
 Public Class SvisteMaschereCambiTests
     Inherits Contabilita
@@ -86,5 +86,20 @@ Public Class SvisteMaschereCambiTests
             Azienda.Campo("VariabiliComuni", "Id_Progetto") = 0.0
         End Try
         Assert.Equal({133.0}, Azienda.Sql(Ditta.Db, "select Tasso from cambi where IdProgetto = 10000002").Rows.Cast(Of DataRow).Select(Function(r) CDbl(r(0))))
+    End Sub
+
+    ''' <summary>The UN rates' query (CambiUnInterroga) with KES chosen and the error check ticked,
+    ''' KES having two rates from 1 March and USD a period overlapping its March: only the two KES
+    ''' rows are listed (the USD overlap was listed too, whatever the currency chosen).</summary>
+    <Fact>
+    Public Sub IlControlloDeiCambiOnuTieneLaValutaScelta()
+        Azienda.Sql(Ditta.Db, "delete from CambiUn")
+        For Each r In {New Object() {"KES", 1, 31, 130}, New Object() {"KES", 1, 31, 131}, New Object() {"USD", 1, 31, 0.9}, New Object() {"USD", 15, 14, 0.91}}
+            Azienda.Sql(Ditta.Db, "insert into CambiUn (IsoValuta, Inizio, Fine, Tasso) values (@p0, @p1, @p2, @p3)", r(0), New Date(2024, 3, CInt(r(1))), New Date(2024, If(CInt(r(1)) = 1, 3, 4), CInt(r(2))), r(3))
+        Next
+        Dim f = Apri("CambiUnInterroga")
+        Scegli(f, "DCValute", "KES")
+        Azienda.ModaliChiuse(Sub() CType(Controllo(f, "CheckErr"), CheckBox).Checked = True)
+        Assert.Equal({"KES", "KES"}, CType(Controllo(f, "DataGrid1"), DataGridView).Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("IsoValuta").Value)))
     End Sub
 End Class
