@@ -123,7 +123,7 @@ Friend Class CambInfoEuroImportaCsv
 		Do Until C_rig = DataGrid1.Rows.Count
 			' Rows are skipped when the code cell is empty or starts with "eur" in any letter
 			' case. The euro's own row is among those skipped.
-			If IsNt(DataGrid1.Rows(C_rig).Cells(CValuta.Text).Value) = False And LCase(DataGrid1.Rows(C_rig).Cells(CValuta.Text).Value) Like "eur*" = False Then
+			If IsNt(DataGrid1.Rows(C_rig).Cells(CValuta.Text).Value) = False And LCase(DataGrid1.Rows(C_rig).Cells(CValuta.Text).Value & "") Like "eur*" = False Then
 				TblInput = "select * from cambiinfoeuro"
 				TblInput += " where"
 				' Once the delete has run, this lookup finds a row only if the sheet lists the

@@ -147,7 +147,7 @@ prosegui:
             ' them, because their KeyPress handlers add the "Col" prefix.
             ValoreControllo = IsNt(DataGrid1.Item(CValuta.Text, C_rig).Value) = False
             Dim verifica_validita As Object
-            verifica_validita = LCase(DataGrid1.Item(CValuta.Text, C_rig).Value)
+            verifica_validita = LCase(DataGrid1.Item(CValuta.Text, C_rig).Value & "")
             ' Like "eur*" on the lowercased code skips every code starting with "eur", in any
             ' case, not only an exact "EUR".
             If ValoreControllo And Not verifica_validita Like "eur*" Then

@@ -102,4 +102,30 @@ Public Class SvisteMaschereCambiTests
         Azienda.ModaliChiuse(Sub() CType(Controllo(f, "CheckErr"), CheckBox).Checked = True)
         Assert.Equal({"KES", "KES"}, CType(Controllo(f, "DataGrid1"), DataGridView).Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("IsoValuta").Value)))
     End Sub
+
+    ''' <summary>The InforEuro import of either form (Command1) for April, its sheet holding a row
+    ''' with no ISO code before KES at 140,5: KES's April rate is stored as 140,5 (the import
+    ''' stopped on the empty code, after April's stored rates had been deleted).</summary>
+    <Theory>
+    <InlineData("DiffCambiInfoEuroImportaCsv")>
+    <InlineData("CambInfoEuroImportaCsv")>
+    Public Sub UnaRigaSenzaCodiceNonFermaLImportazioneInforEuro(maschera As String)
+        Azienda.Sql(Ditta.Db, "delete from CambiInfoEuro where Inizio = @p0", New Date(2024, 4, 1))
+        Azienda.Sql(Ditta.Db, "insert into CambiInfoEuro (IsoValuta, Inizio, Fine, Tasso) values ('KES', @p0, @p1, 125)", New Date(2024, 4, 1), New Date(2024, 4, 30))
+        Try
+            Azienda.Sql("CoGeDatiTemp", "delete from InforEuro")
+        Catch ex As Exception
+            ' No sheet was ever imported on this machine: the table is made as the import makes it.
+            Azienda.Sql("CoGeDatiTemp", "create table InforEuro (Col1 varchar (255) NULL, Col2 varchar (255) NULL, Col3 varchar (255) NULL, Col4 varchar (255) NULL)")
+        End Try
+        Azienda.Sql("CoGeDatiTemp", "insert into InforEuro (Col1, Col2, Col3, Col4) values ('1', 'Ruritania', NULL, '3')")
+        Azienda.Sql("CoGeDatiTemp", "insert into InforEuro (Col1, Col2, Col3, Col4) values ('2', 'Kenya', 'KES', '140,5')")
+        Dim f = Azienda.Maschera(maschera)
+        Controllo(f, "Inizio").Text = "01/04/2024"
+        Azienda.ModaliChiuse(Sub() Azienda.Evento(Controllo(f, "Fine"), "OnEnter", EventArgs.Empty))
+        Controllo(f, "CValuta").Text = "Col3"
+        Controllo(f, "CTasso").Text = "Col4"
+        Azienda.ModaliChiuse(Sub() Azienda.Evento(Controllo(f, "Command1"), "OnClick", EventArgs.Empty))
+        Assert.Equal({140.5}, Azienda.Sql(Ditta.Db, "select Tasso from CambiInfoEuro where IsoValuta = 'KES' and Inizio = @p0", New Date(2024, 4, 1)).Rows.Cast(Of DataRow).Select(Function(r) CDbl(r(0))))
+    End Sub
 End Class
