@@ -134,6 +134,10 @@ prosegui:
         If IsNt(CValuta.Text) = True Then
             Exit Sub
         End If
+        If Not DataGrid1.Columns.Contains(CValuta.Text) Or Not DataGrid1.Columns.Contains(CTasso.Text) Then
+            MsgBox(S_WrongSelectio)
+            Exit Sub
+        End If
         CmdPlay_Click(Me)
         ' All rates stored for this start date are deleted first, so the import replaces them. The
         ' per-row lookup below then normally finds nothing and adds a new row.

@@ -110,6 +110,30 @@ Public Class SvisteMaschereCambiTests
     <InlineData("DiffCambiInfoEuroImportaCsv")>
     <InlineData("CambInfoEuroImportaCsv")>
     Public Sub UnaRigaSenzaCodiceNonFermaLImportazioneInforEuro(maschera As String)
+        Dim f = FoglioDiAprile(maschera)
+        Controllo(f, "CValuta").Text = "Col3"
+        Controllo(f, "CTasso").Text = "Col4"
+        Azienda.ModaliChiuse(Sub() Azienda.Evento(Controllo(f, "Command1"), "OnClick", EventArgs.Empty))
+        Assert.Equal({140.5}, CambiKesDiAprile())
+    End Sub
+
+    ''' <summary>The InforEuro import by difference (DiffCambiInfoEuroImportaCsv, Command1) with the
+    ''' currency column typed as a number but not confirmed with Enter: a message, and April's
+    ''' stored KES rate is still there (it was deleted before the sheet was read, then the import
+    ''' stopped on the unknown column).</summary>
+    <Fact>
+    Public Sub UnaColonnaNonConfermataNonCancellaICambiDellaDifferenza()
+        Dim f = FoglioDiAprile("DiffCambiInfoEuroImportaCsv")
+        Controllo(f, "CValuta").Text = "3"
+        Controllo(f, "CTasso").Text = "Col4"
+        Azienda.ModaliChiuse(Sub() Azienda.Evento(Controllo(f, "Command1"), "OnClick", EventArgs.Empty))
+        Assert.Equal({125.0}, CambiKesDiAprile())
+    End Sub
+
+    ''' <summary>April's KES rate stored as 125 and the InforEuro sheet read into CoGeDatiTemp, a row
+    ''' with no ISO code before KES at 140,5 (code in Col3, rate in Col4); returns the import form
+    ''' named, with April as its period and the sheet in its grid.</summary>
+    Private Function FoglioDiAprile(maschera As String) As Form
         Azienda.Sql(Ditta.Db, "delete from CambiInfoEuro where Inizio = @p0", New Date(2024, 4, 1))
         Azienda.Sql(Ditta.Db, "insert into CambiInfoEuro (IsoValuta, Inizio, Fine, Tasso) values ('KES', @p0, @p1, 125)", New Date(2024, 4, 1), New Date(2024, 4, 30))
         Try
@@ -123,9 +147,10 @@ Public Class SvisteMaschereCambiTests
         Dim f = Azienda.Maschera(maschera)
         Controllo(f, "Inizio").Text = "01/04/2024"
         Azienda.ModaliChiuse(Sub() Azienda.Evento(Controllo(f, "Fine"), "OnEnter", EventArgs.Empty))
-        Controllo(f, "CValuta").Text = "Col3"
-        Controllo(f, "CTasso").Text = "Col4"
-        Azienda.ModaliChiuse(Sub() Azienda.Evento(Controllo(f, "Command1"), "OnClick", EventArgs.Empty))
-        Assert.Equal({140.5}, Azienda.Sql(Ditta.Db, "select Tasso from CambiInfoEuro where IsoValuta = 'KES' and Inizio = @p0", New Date(2024, 4, 1)).Rows.Cast(Of DataRow).Select(Function(r) CDbl(r(0))))
-    End Sub
+        Return f
+    End Function
+
+    Private Function CambiKesDiAprile() As IEnumerable(Of Double)
+        Return Azienda.Sql(Ditta.Db, "select Tasso from CambiInfoEuro where IsoValuta = 'KES' and Inizio = @p0", New Date(2024, 4, 1)).Rows.Cast(Of DataRow).Select(Function(r) CDbl(r(0)))
+    End Function
 End Class
