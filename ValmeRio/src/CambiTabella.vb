@@ -130,7 +130,7 @@ Friend Class CambiTabella
 
             SalvaQualeCambioProgetto(C_Progetto, 3)
 
-            SalvaDataCambiProgetto(Id_Progetto, Option51, Check2)
+            SalvaDataCambiProgetto(C_Progetto, Option51, Check2)
 
 
             cn.Execute("UPDATE CambiFissi Set  idSedeLocale = " & Id_SedeGlobale & " WHERE IdProgetto=" & C_Progetto)

@@ -88,6 +88,30 @@ Public Class SvisteMaschereCambiTests
         Assert.Equal({133.0}, Azienda.Sql(Ditta.Db, "select Tasso from cambi where IdProgetto = 10000002").Rows.Cast(Of DataRow).Select(Function(r) CDbl(r(0))))
     End Sub
 
+    ''' <summary>A project's rates table opened from the ONG project, Pozzi Kenya chosen in it, the
+    ''' summary date picked, the document date unticked and the rates applied (Command1) with the
+    ''' settings saved: Pozzi Kenya keeps those dates and ONG's stay as they were (they were saved
+    ''' on ONG).</summary>
+    <Fact>
+    Public Sub LaTabellaCambiSalvaLeDateDelProgettoScelto()
+        Dim prima = Azienda.Sql(Ditta.Db, "select ID, UseDDoc, UseDReport from progetti where ID in (10000001, 10000002)")
+        Azienda.Campo("VariabiliComuni", "Id_Progetto") = 10000001.0
+        Try
+            Dim f = Apri("CambiTabella")
+            Scegli(f, "DcProgettoL1", 10000002)
+            CType(Controllo(f, "Option50"), RadioButton).Checked = True
+            CType(Controllo(f, "Check2"), CheckBox).Checked = False
+            BudgetCambiTxtTests.Dialoghi(Sub() CType(Controllo(f, "Command1"), Button).PerformClick(), {}, DialogResult.Yes, DialogResult.Yes)
+            Dim t = Azienda.Sql(Ditta.Db, "select ID, UseDDoc, UseDReport from progetti where ID in (10000001, 10000002) order by ID")
+            Assert.Equal({"10000001 True True", "10000002 False False"}, t.Rows.Cast(Of DataRow).Select(Function(r) String.Join(" ", r.ItemArray)))
+        Finally
+            Azienda.Campo("VariabiliComuni", "Id_Progetto") = 0.0
+            For Each r As DataRow In prima.Rows
+                Azienda.Sql(Ditta.Db, "update progetti set UseDDoc = @p1, UseDReport = @p2 where ID = @p0", r(0), r(1), r(2))
+            Next
+        End Try
+    End Sub
+
     ''' <summary>The UN rates' query (CambiUnInterroga) with KES chosen and the error check ticked,
     ''' KES having two rates from 1 March and USD a period overlapping its March: only the two KES
     ''' rows are listed (the USD overlap was listed too, whatever the currency chosen).</summary>
