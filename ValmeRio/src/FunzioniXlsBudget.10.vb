@@ -71,8 +71,7 @@ Partial Module FunzioniXlsBudget
                 sql = sql & vbCrLf & "+ sum(" & Nome_tabella & ".Revision5)) As revision,"
                 sql = sql & vbCrLf & "sum(" & Nome_tabella & ".BudgetRevised5) as budgetrevised  "
             ' Any other N_revisione, 0 included, counts no revision and takes the eligible budget
-            ' from an original budget column. Here a currency that is neither 1001 nor the report
-            ' one takes BudgetProposal.
+            ' from the same original budget column as BudgetPrevisto above.
             Case Else
                 sql = sql & vbCrLf & ", 0 As revision,"
                 If Id_Valuta = 1001 Or IsNt(Id_Valuta) Then
@@ -80,7 +79,7 @@ Partial Module FunzioniXlsBudget
                 ElseIf Id_Valuta = F_ValutaReport(Id_Progetto) Then
                     sql = sql & vbCrLf & " Sum( " & Nome_tabella & ".BudgetProposal) AS BudgetRevised "
                 Else
-                    sql = sql & vbCrLf & " sum(" & Nome_tabella & ".BudgetProposal) as budgetrevised "
+                    sql = sql & vbCrLf & " sum(" & Nome_tabella & ".BudgetApproved) as budgetrevised "
                 End If
         End Select
         ' This is appended straight after budgetrevised with no separator, so it has to bring its

@@ -3,8 +3,9 @@ Imports Xunit
 
 ''' <summary>
 ''' Slips in the budget functions (FunzioniBudget): the AICS reserve count writes to
-''' every project and clears the direct-cost flag of other projects' accounts, and the purchase
-''' procedure look-up ignores the procedure type.
+''' every project and clears the direct-cost flag of other projects' accounts, the purchase
+''' procedure look-up ignores the procedure type, and the budget template export (FunzioniXlsBudget)
+''' takes the eligible budget from another column than the first budget.
 ''' </summary>
 Public Class SvisteFunzioniBudgetTests
     Inherits Contabilita
@@ -50,5 +51,31 @@ Public Class SvisteFunzioniBudgetTests
     Public Sub LaProceduraDAcquistoRispettaIlTipo()
         Azienda.Sql(Ditta.Db, "insert into CespitiProceduraAcquisti (ID, Descrizione, Minimo, Massimo, Finanziatore, IdTipo) values (761, @p0, 0, 5000, 'AICS76', 2), (762, @p1, 0, 5000, 'AICS76', 1)", "Servizi", "Forniture")
         Assert.Equal(762.0, CDbl(Azienda.Chiama("FunzioniBudget", "F_Procedura", 1500.0, "Euro", New Date(2024, 6, 3), 1.0, "AICS76")))
+    End Sub
+
+    ''' <summary>The budget template export (FunzioniXlsBudget.EsportaStTemplateBudget) with no
+    ''' revision, in KES, neither euro nor the project's report currency: the account approved at 800
+    ''' and proposed at 1000 shows 800 as first budget and as eligible budget (the eligible budget
+    ''' took the proposal, 1000).</summary>
+    <Fact>
+    Public Sub IlTemplateSenzaRevisioneUsaLoStessoBudget()
+        Azienda.Chiama("funzioniSynchroTabelleStandard", "CreaTabellaBudget", "BudgetXls40")
+        Azienda.Sql(Ditta.Db, "insert into BudgetXls40 (ID, IDConto, IDValuta, NumeroConto, NomeConto, ContoReport, BudgetApproved, BudgetProposal) values (10000001, 100, 1002, 'C.IV.1.1', @p0, 'C.IV.1.1', 800, 1000)", "Banca Roma")
+        Azienda.Chiama("GestisciExcel", "CreateExcel", "")
+        Dim xl As Object = Azienda.Campo("GestisciExcel", "MyXl")
+        xl.Application.ActiveSheet.Name = "BudgetAndExpenditures"
+        Dim filtri = {"Id_Progetto", "Id_Valuta", "NomeContabilità"}
+        Dim prima = filtri.Select(Function(n) Azienda.Campo("VariabiliComuni", n)).ToArray()
+        Dim giorni = Enumerable.Repeat(New Date(2024, 1, 1), 21).ToArray()
+        Try
+            Azienda.Campo("VariabiliComuni", "Id_Valuta") = 1002.0
+            Azienda.Campo("VariabiliComuni", "NomeContabilità") = "Partitadoppia"
+            Azienda.ModaliChiuse(Sub() Azienda.Chiama("FunzioniXlsBudget", "EsportaStTemplateBudget", 0, giorni(0), New Date(2024, 12, 31), giorni(0), New Date(2024, 12, 31), CShort(0), 0, "KES", "BudgetXls40", False, giorni))
+        Finally
+            For k = 0 To filtri.Length - 1
+                Azienda.Campo("VariabiliComuni", filtri(k)) = prima(k)
+            Next
+        End Try
+        Assert.Equal("800 800", CStr(xl.Application.Cells.Item(5, 3).Value) & " " & CStr(xl.Application.Cells.Item(5, 5).Value))
     End Sub
 End Class
