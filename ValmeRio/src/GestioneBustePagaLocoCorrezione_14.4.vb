@@ -368,14 +368,16 @@ ERR_PARAMETRI:
             If Not IsNt(OneriOng4.Text) Then tot_oneriong = tot_oneriong + CDbl(OneriOng4.Text) + 0
 
             EmolumentoLordo.Text = FormatNumber(importoEurodepositi + tot_oneri + tot_oneriong, 2)
+        Else
+            tot_oneri = CDbl(IrpefLorda.Text) + 0
         End If
 
 
         ' Net pay is deposits minus the five standard charges only; the five OneriOng charges
         ' raise the gross but are never deducted here. Worked example with deposits 1.000,00,
         ' charges 100,00 and OneriOng 50,00: gross is 1.150,00 and net is 900,00. When
-        ' C_Personalizza is False both totals stay 0, so net equals deposits and gross stays
-        ' "0,00".
+        ' C_Personalizza is False the IRPEF takes the charges' place, so deposits 1.000,00 with
+        ' IRPEF 100,00 give a net of 900,00, and gross stays "0,00".
         EmolumentoNetto.Text = FormatNumber(importoEurodepositi - tot_oneri, 2)
 
 

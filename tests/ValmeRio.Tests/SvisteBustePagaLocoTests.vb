@@ -5,7 +5,7 @@ Imports Xunit
 ''' Slips in the local payslips: the correction did not take back a payment whose
 ''' amount was cleared, an advance without a payment was not posted, and the payment of local
 ''' charges (GestioneBustePagaLocoPagOneriLocali) asked for a misspelled column, so its list of
-''' banks stayed empty.
+''' banks stayed empty; the correction's net pay also left out the IRPEF.
 ''' </summary>
 Public Class SvisteBustePagaLocoTests
     Inherits Contabilita
@@ -40,6 +40,19 @@ Public Class SvisteBustePagaLocoTests
         Assert.Empty(Clic(correzione, "Command2"))
         Assert.Equal("", Movimenti(pagamento))
         Assert.Equal(0, Azienda.Sql(Ditta.Db, Pagamenti, 47).Rows.Count)
+    End Sub
+
+    ''' <summary>A local payslip of 1000 with IRPEF 100, paid 900 (GestioneBustePagaLoco), opened
+    ''' in its correction: the net pay is 900,00 and the balance 0,00 (the net pay left the IRPEF
+    ''' out, 1.000,00, which left a balance of 100,00 and was stored on a save).</summary>
+    <Fact>
+    Public Sub LaCorrezioneToglieLIrpefDalNetto()
+        BustaLocale(49, "Acconti", "900")
+        Dim numero = CInt(Azienda.Sql(Ditta.Db, "select NumeroTransazione from bustetesta where IDContatto = 49").Rows(0)(0))
+        Azienda.ChiudiForm()
+        Correggi(numero)
+        Dim correzione = Azienda.Maschera("GestioneBustePagaLocoCorrezione_14")
+        Assert.Equal("900,00 0,00", Controllo(correzione, "EmolumentoNetto").Text & " " & Controllo(correzione, "Balance").Text)
     End Sub
 
     ''' <summary>A local payslip of 1000 with IRPEF 100 and an advance of 200 but no payment
