@@ -77,14 +77,13 @@ ControllaErrore:
 			
 			Me.Cursor = System.Windows.Forms.Cursors.AppStarting
 			Dim TassoCambio As Decimal
-			' The amount is saved as typed, before conversion. The field then shows the converted
-			' value, which is not saved here.
-			Salvataggio("BudgetProposal", (BudgetApproved.Text))
 			Me.Cursor = System.Windows.Forms.Cursors.Default
             TassoCambio = CType(RateOfExchange.Text, Decimal)
             ' The amount is divided by the rate and shown with two decimals. For example, 1000 at
             ' a rate of 1,25 shows as 800,00. A second F3 divides the shown value again.
             BudgetApproved.Text = FormatNumber((CDbl(BudgetApproved.Text) / TassoCambio), 2)
+			' The converted value shown is the one saved.
+			Salvataggio("BudgetProposal", (BudgetApproved.Text))
 			' The whole text is selected so the next typing replaces the converted value.
 			BudgetApproved.SelectionStart = 0
 			BudgetApproved.SelectionLength = Len(BudgetApproved.Text)

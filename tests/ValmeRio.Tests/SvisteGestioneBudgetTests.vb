@@ -4,8 +4,8 @@ Imports Xunit
 ''' <summary>
 ''' Slips in the budget management of a project (Gestione_budget, opened by the budget
 ''' menu's ComBudget1, and its balances window GestioneBudgetVisualizzaSaldi): the balances of a
-''' revision had an extra parenthesis in their query, and closing the budget saved its summary row
-''' without the project.
+''' revision had an extra parenthesis in their query, closing the budget saved its summary row
+''' without the project, and F3 in the budget box saved the amount before converting it.
 ''' </summary>
 Public Class SvisteGestioneBudgetTests
     Inherits Contabilita
@@ -64,5 +64,29 @@ Public Class SvisteGestioneBudgetTests
         Assert.Equal({CStr(Azienda.Chiama("ModuleTraduzioni", "S_Salvo"))}, messaggi)
         Dim t = Azienda.Sql(Ditta.Db, "select Idprogetto from BudgetRiepilogo")
         Assert.Equal({"10000001"}, t.Rows.Cast(Of DataRow).Select(Function(r) If(IsDBNull(r(0)), "NULL", CStr(r(0)))))
+    End Sub
+
+    ''' <summary>Budget management of a project reported in KES at a budget rate of 1,25
+    ''' (Gestione_budget): the account's row double-clicked, 1000 typed in the budget box and F3
+    ''' pressed: the box shows 800,00 and the row's proposal holds the same 800 (it stored the typed
+    ''' 1000, and the converted amount shown was never saved).</summary>
+    <Fact>
+    Public Sub F3NelBudgetSalvaLImportoConvertito()
+        Apri("Avvio_budget")
+        Dim pc = CStr(Azienda.Campo("ApriDbSede", "NomePc"))
+        Azienda.Sql(Ditta.Db, "insert into progetti (ID, TitoloBreve, IdSede, Chiuso, IdValutaReport, IdDateStart) values (10000046, @p0, 2, 0, 1002, @p1)", "Pozzi KES", New Date(2024, 1, 1))
+        Azienda.Sql(Ditta.Db, "insert into progettitermine (id, idprogettoprincipale, Rendiconto, TassoBudget) values (10000046, 0, 30, 1.25)")
+        Azienda.Sql(Ditta.Db, "delete from [TmpRevision" & pc & "]")
+        Azienda.Sql(Ditta.Db, "insert into [TmpRevision" & pc & "] (IDConto, IDValuta, ContoReport, NomeConto, BudgetApproved, BudgetProposal) values (100, 1002, 'C.IV.1.1', @p0, 800, 1000)", "Banca Roma")
+        Azienda.Campo("VariabiliComuni", "Id_Progetto") = 10000046.0
+        Dim f = Apri("Gestione_budget")
+        Dim g = CType(Controllo(f, "DataGrid1"), DataGridView)
+        g.CurrentCell = g.Rows(0).Cells.Cast(Of DataGridViewCell).First(Function(c) c.Visible)
+        Azienda.ModaliChiuse(Sub() Azienda.Evento(g, "OnDoubleClick", EventArgs.Empty))
+        Dim box = Controllo(f, "BudgetApproved")
+        box.Text = "1000"
+        Azienda.ModaliChiuse(Sub() Azienda.Evento(box, "OnKeyUp", New KeyEventArgs(Keys.F3)))
+        Dim proposta = CDec(Azienda.Sql(Ditta.Db, "select BudgetProposal from [TmpRevision" & pc & "]").Rows(0)(0))
+        Assert.Equal("800,00 800", box.Text & " " & proposta.ToString("0"))
     End Sub
 End Class
