@@ -154,9 +154,6 @@ Partial Friend Class I_PD
         If IsDate(SAData_report.Text) = False Or SAData_report.Text = CStr(Today) Then
             SAData_report.Text = SAData.Text
         End If
-        ' The report date is reset to the movement date on every entry, so a report date typed
-        ' earlier is not kept.
-        SAData_report.Text = SAData.Text
         With SAData_report
             .Select(0, Len(.Text))
         End With

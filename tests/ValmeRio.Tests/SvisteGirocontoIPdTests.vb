@@ -3,7 +3,8 @@ Imports Xunit
 
 ''' <summary>
 ''' Slips in the journal-entry form I_PD: the account diversion's euro box (tab 9)
-''' converted a currency amount that is no number when it got the focus.
+''' converted a currency amount that is no number when it got the focus, and the report date of a
+''' simple payment was set back to the movement date each time its box was entered.
 ''' </summary>
 Public Class SvisteGirocontoIPdTests
     Inherits Contabilita
@@ -27,5 +28,18 @@ Public Class SvisteGirocontoIPdTests
         euro.Text = "100,00"
         Azienda.ModaliChiuse(Sub() Azienda.Evento(euro, "OnEnter", EventArgs.Empty))
         Assert.Equal("100,00", euro.Text)
+    End Sub
+
+    ''' <summary>Payment - Simple to Simple with movement date 15/01/2024 and report date
+    ''' 20/01/2024 typed: entering the report date box again keeps 20/01/2024 (it was overwritten
+    ''' with the movement date on every entry).</summary>
+    <Fact>
+    Public Sub LaDataReportDelPagamentoSempliceRestaAlRientro()
+        Dim f = Azienda.Maschera("I_PD")
+        Controllo(f, "SAData").Text = "15/01/2024"
+        Dim report = Controllo(f, "SAData_report")
+        report.Text = "20/01/2024"
+        Azienda.ModaliChiuse(Sub() Azienda.Evento(report, "OnEnter", EventArgs.Empty))
+        Assert.Equal("20/01/2024", report.Text)
     End Sub
 End Class
