@@ -118,7 +118,7 @@ ControllaErrore:
             Budget_1_1.SelectionStart = 0
             Budget_1_1.SelectionLength = Len(Budget_1_1.Text)
 
-            Salvataggio("BudgetProposal", (Budget_1_1.Text))
+            Salvataggio("expenses_1_1", (Budget_1_1.Text))
 
         End If
     End Sub

@@ -5,7 +5,8 @@ Imports Xunit
 ''' Slips in the budget management of a project (Gestione_budget, opened by the budget
 ''' menu's ComBudget1, and its balances window GestioneBudgetVisualizzaSaldi): the balances of a
 ''' revision had an extra parenthesis in their query, closing the budget saved its summary row
-''' without the project, and F3 in the budget box saved the amount before converting it.
+''' without the project, F3 in the budget box saved the amount before converting it, and F3 in the
+''' first period's box wrote over the account's budget.
 ''' </summary>
 Public Class SvisteGestioneBudgetTests
     Inherits Contabilita
@@ -72,10 +73,36 @@ Public Class SvisteGestioneBudgetTests
     ''' 1000, and the converted amount shown was never saved).</summary>
     <Fact>
     Public Sub F3NelBudgetSalvaLImportoConvertito()
+        Dim f = BudgetInKes()
+        Dim box = Controllo(f, "BudgetApproved")
+        box.Text = "1000"
+        Azienda.ModaliChiuse(Sub() Azienda.Evento(box, "OnKeyUp", New KeyEventArgs(Keys.F3)))
+        Dim r = Azienda.Sql(Ditta.Db, "select BudgetProposal from [TmpRevision" & CStr(Azienda.Campo("ApriDbSede", "NomePc")) & "]").Rows(0)
+        Assert.Equal("800,00 800", box.Text & " " & CDec(r(0)).ToString("0"))
+    End Sub
+
+    ''' <summary>The same project, 500 typed in the first period's box and F3 pressed: the period
+    ''' holds the converted 400 and the account's proposal stays 1000 (the period's amount was
+    ''' written over the proposal).</summary>
+    <Fact>
+    Public Sub F3NelPrimoPeriodoNonToccaIlBudget()
+        Dim f = BudgetInKes()
+        Dim box = Controllo(f, "Budget_1_1")
+        box.Text = "500"
+        Azienda.ModaliChiuse(Sub() Azienda.Evento(box, "OnKeyUp", New KeyEventArgs(Keys.F3)))
+        Dim r = Azienda.Sql(Ditta.Db, "select Expenses_1_1, BudgetProposal from [TmpRevision" & CStr(Azienda.Campo("ApriDbSede", "NomePc")) & "]").Rows(0)
+        Assert.Equal("400 1000", CDec(r(0)).ToString("0") & " " & CDec(r(1)).ToString("0"))
+    End Sub
+
+    ''' <summary>Opens the budget management of a project reported in KES at a budget rate of 1,25
+    ''' with one account, approved 800 and proposed 1000, and double-clicks its row.</summary>
+    Private Function BudgetInKes() As Form
         Apri("Avvio_budget")
         Dim pc = CStr(Azienda.Campo("ApriDbSede", "NomePc"))
-        Azienda.Sql(Ditta.Db, "insert into progetti (ID, TitoloBreve, IdSede, Chiuso, IdValutaReport, IdDateStart) values (10000046, @p0, 2, 0, 1002, @p1)", "Pozzi KES", New Date(2024, 1, 1))
-        Azienda.Sql(Ditta.Db, "insert into progettitermine (id, idprogettoprincipale, Rendiconto, TassoBudget) values (10000046, 0, 30, 1.25)")
+        If Azienda.Sql(Ditta.Db, "select * from progetti where ID = 10000046").Rows.Count = 0 Then
+            Azienda.Sql(Ditta.Db, "insert into progetti (ID, TitoloBreve, IdSede, Chiuso, IdValutaReport, IdDateStart) values (10000046, @p0, 2, 0, 1002, @p1)", "Pozzi KES", New Date(2024, 1, 1))
+            Azienda.Sql(Ditta.Db, "insert into progettitermine (id, idprogettoprincipale, Rendiconto, TassoBudget) values (10000046, 0, 30, 1.25)")
+        End If
         Azienda.Sql(Ditta.Db, "delete from [TmpRevision" & pc & "]")
         Azienda.Sql(Ditta.Db, "insert into [TmpRevision" & pc & "] (IDConto, IDValuta, ContoReport, NomeConto, BudgetApproved, BudgetProposal) values (100, 1002, 'C.IV.1.1', @p0, 800, 1000)", "Banca Roma")
         Azienda.Campo("VariabiliComuni", "Id_Progetto") = 10000046.0
@@ -83,10 +110,6 @@ Public Class SvisteGestioneBudgetTests
         Dim g = CType(Controllo(f, "DataGrid1"), DataGridView)
         g.CurrentCell = g.Rows(0).Cells.Cast(Of DataGridViewCell).First(Function(c) c.Visible)
         Azienda.ModaliChiuse(Sub() Azienda.Evento(g, "OnDoubleClick", EventArgs.Empty))
-        Dim box = Controllo(f, "BudgetApproved")
-        box.Text = "1000"
-        Azienda.ModaliChiuse(Sub() Azienda.Evento(box, "OnKeyUp", New KeyEventArgs(Keys.F3)))
-        Dim proposta = CDec(Azienda.Sql(Ditta.Db, "select BudgetProposal from [TmpRevision" & pc & "]").Rows(0)(0))
-        Assert.Equal("800,00 800", box.Text & " " & proposta.ToString("0"))
-    End Sub
+        Return f
+    End Function
 End Class
