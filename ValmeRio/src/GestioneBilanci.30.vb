@@ -13,7 +13,7 @@ Partial Module GestioneBilanci
 
         ' Both sums are net figures: euro deposits minus withdrawals, and foreign-currency debit
         ' minus credit. With no matching rows, SQL SUM gives NULL, so the IsNt checks below leave
-        ' conti at 0.
+        ' conti and DValuta at 0.
         sql = "select sum(Eurodepositi-europrelievi) as Importo, sum(DValuta-AValuta) as DValuta"
         sql = sql & vbCrLf & " from partitadoppia"
         sql = sql & vbCrLf & " where (idconto = " & F_ContoInvii() & ")"
@@ -28,6 +28,7 @@ Partial Module GestioneBilanci
         sql = sql & vbCrLf & " and datatransazione < " & ModuliUniversali.MinoreStringaData(data)
 
         conti = 0
+        DValuta = 0
         With rrcd1
             .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If Not .EOF Then

@@ -31,12 +31,13 @@ Partial Module GestioneBilanci
         sql = sql & vbCrLf & " and datatransazione < " & MinoreStringaData(data)
 
         Importo = 0
+        DValuta = 0
         With rrcd1
             ' rrcd1 and rrcd4 are shared recordsets and have to be closed when this method is
             ' entered, because ADODB will not open a recordset that is already open.
             .Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
             ' SUM over no matching rows returns one row with Null values. In that case Importo
-            ' stays 0 and DValuta is not assigned.
+            ' and DValuta stay 0.
             If Not (.EOF) Then
                 If Not IsNt(.Fields("importo").Value) Then
                     Importo = .Fields("importo").Value
@@ -221,9 +222,10 @@ Partial Module GestioneBilanci
 
 
         Importo = 0
+        DValuta = 0
 
-        ' Importo is reset before this query but DValuta is not. If the DValuta read below is
-        ' skipped, the value from the first series stays in place.
+        ' Importo and DValuta are reset before this query, so a Null sum leaves them at 0 rather
+        ' than at the first series' values.
         sql = "select sum(Eurodepositi-europrelievi) as Importo , sum(DValuta-AValuta) as DValuta"
         sql = sql & vbCrLf & " from partitadoppia"
         sql = sql & vbCrLf & " where (idconto = " & F_ContoTransfersDaLoco & ")"

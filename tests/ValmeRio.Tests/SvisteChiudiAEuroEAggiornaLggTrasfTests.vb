@@ -52,4 +52,34 @@ Public Class SvisteChiudiAEuroEAggiornaLggTrasfTests
         Dim t = Azienda.Sql(Ditta.Db, "select idconto, eurodepositi - europrelievi, isnull(DValuta, 0) - isnull(AValuta, 0) from partitadoppia where Description = @p0 and numerotransazione = (select max(numerotransazione) from partitadoppia where Description = @p0) order by idconto", "Apertura 78")
         Assert.Equal("210:-400:0 230:400:0", String.Join(" ", t.Rows.Cast(Of DataRow).Select(Function(r) CInt(r(0)) & ":" & CDec(r(1)).ToString("0") & ":" & CDec(r(2)).ToString("0"))))
     End Sub
+
+    ''' <summary>Project 10000002's funds sent (210) hold 1000 euro and 150000 shillings, its transfers
+    ''' from the field (230) 400 euro with no currency amount: the loco pair of the project's closing
+    ''' (AggiornaLgg_TrasfPr), on 230 and 210, carries no currency (it carried the first pair's
+    ''' 150000).</summary>
+    <Fact>
+    Public Sub LaSerieLocoDelProgettoNonPrendeLaValutaDegliInvii()
+        Const Riga = "insert into partitadoppia (NumeroTransazione, IdSede, DataTransazione, DataReport, IDConto, IdGruppo, IDContatto, IdProgetto, idprogettorendiconto, IdSedeCompetenza, IdSedeAmm, IdValuta, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi, DValuta, AValuta) values (@p0, 1, @p1, @p1, @p2, 52, 0, 10000001, 10000002, 2, 2, @p3, @p4, 0, @p5, 0, @p6, @p7)"
+        Azienda.Sql(Ditta.Db, Riga, 786, New Date(2024, 3, 1), 210, 1002, 150000, 1000, 150000, 0)
+        Azienda.Sql(Ditta.Db, Riga, 787, New Date(2024, 3, 1), 230, 1001, 400, 400, DBNull.Value, DBNull.Value)
+        Azienda.ModaliChiuse(Sub() Azienda.Chiama("GestioneBilanci", "AggiornaLgg_TrasfPr", 10000002.0, New Date(2024, 12, 31), New Date(2024, 12, 31), "Apertura 79", 0.0))
+        Dim t = Azienda.Sql(Ditta.Db, "select count(*), sum(eurodepositi - europrelievi), sum(isnull(DValuta, 0) - isnull(AValuta, 0)) from partitadoppia where Description = @p0 and idconto = 230", "Apertura 79")
+        Assert.Equal("1:400:0", String.Join(":", t.Rows(0).ItemArray.Select(Function(v) CDec(v).ToString("0"))))
+    End Sub
+
+    ''' <summary>The NGO's office 3 holds 500 euro and 50000 shillings on the transfers from the
+    ''' field (230), office 4 400 euro with no currency amount on the funds sent (210): after office
+    ''' 3's opening, office 4's first pair (Aggiorna_Lgg_Trasf), on 200 and 210, carries no currency
+    ''' (it carried the 50000 of office 3's run).</summary>
+    <Fact>
+    Public Sub IlPrimoGiroDeiTrasferimentiNonPrendeLaValutaDellaSedePrima()
+        Const Riga = "insert into partitadoppia (NumeroTransazione, IdSede, DataTransazione, DataReport, IDConto, IdGruppo, IDContatto, IdProgetto, idprogettorendiconto, IdSedeCompetenza, IdSedeAmm, IdValuta, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi, DValuta, AValuta) values (@p0, 1, @p1, @p1, @p2, 52, 0, 10000001, 10000001, @p3, @p3, @p4, @p5, 0, @p6, 0, @p7, 0)"
+        Azienda.Sql(Ditta.Db, Riga, 788, New Date(2024, 1, 10), 230, 3, 1002, 50000, 500, 50000)
+        Azienda.Sql(Ditta.Db, Riga, 789, New Date(2024, 1, 10), 210, 4, 1001, 400, 400, DBNull.Value)
+        For Each sede In {3.0, 4.0}
+            Azienda.ModaliChiuse(Sub() Azienda.Chiama("GestioneBilanci", "Aggiorna_Lgg_Trasf", 10000001.0, New Date(2024, 2, 1), New Date(2024, 2, 1), "Apertura 80", sede))
+        Next
+        Dim t = Azienda.Sql(Ditta.Db, "select count(*), sum(isnull(DValuta, 0) - isnull(AValuta, 0)) from partitadoppia where Description = @p0 and idconto = 200", "Apertura 80")
+        Assert.Equal("1:0", String.Join(":", t.Rows(0).ItemArray.Select(Function(v) CDec(v).ToString("0"))))
+    End Sub
 End Class
