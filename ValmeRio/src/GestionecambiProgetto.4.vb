@@ -77,7 +77,9 @@ Partial Module GestionecambiProgetto
 
         If IsNt(DataDef) Then
 
-            DataDef = DataStartElaborazione()
+            ' The date DataStartElaborazione writes as SQL text: the project's locked date, or
+            ' LaDataDef when there is no project.
+            DataDef = If(IsNt(Id_Progetto), LaDataDef(), LaDataDefProgetto(Id_Progetto))
 
         End If
 

@@ -64,4 +64,22 @@ Public Class SvisteQuadratureCambiProgettoTests
         Dim r = Azienda.Sql(Ditta.Db, "select sum(DareRendiconto), sum(AvereRendiconto) from partitadoppia where NumeroTransazione = 8002").Rows(0)
         Assert.Equal("50 50", CDec(r(0)).ToString("0.##") & " " & CDec(r(1)).ToString("0.##"))
     End Sub
+
+    ''' <summary>A KES entry of June 2024 of project 10000002, a stored rate of 125 shillings for
+    ''' June, and no job run before that set the processing start date: the stored-period rates
+    ''' (Applica_MP) value its 2500 shillings at 20 euro (it stopped on converting the date's SQL
+    ''' text into a date).</summary>
+    <Fact>
+    Public Sub IlCambioDeiPeriodiPartePureSenzaDataDiElaborazione()
+        Azienda.Sql(Ditta.Db, "insert into cambi (IdValuta, Inizio, Fine, Tasso, IdProgetto) values (1002, @p0, @p1, 125, 10000002)", New Date(2024, 6, 1), New Date(2024, 6, 30))
+        Azienda.Sql(Ditta.Db, "insert into partitadoppia (NumeroTransazione, IdSede, DataTransazione, DataReport, IdConto, IdValuta, IsoValuta, IdProgetto, idprogettorendiconto, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi, TassoCambio) values (8004, 1, @p0, @p0, 100, 1002, 'KES', 10000002, 10000002, 2500, 0, 25, 0, 100)", New Date(2024, 6, 10))
+        Azienda.Campo("VariabiliComuni", "Id_Progetto") = 10000002.0
+        Azienda.Campo("VariabiliComuni", "DataDef") = New Date()
+        Try
+            SuContabilita("Partitadoppia", Sub() Azienda.Chiama("GestionecambiProgetto", "Applica_MP", 1002.0, New Date(2024, 6, 1), New Date(2024, 6, 30), False, 0))
+        Finally
+            Azienda.Campo("VariabiliComuni", "Id_Progetto") = 0.0
+        End Try
+        Assert.Equal(20D, CDec(Azienda.Sql(Ditta.Db, "select EuroDepositi from partitadoppia where NumeroTransazione = 8004").Rows(0)(0)))
+    End Sub
 End Class
