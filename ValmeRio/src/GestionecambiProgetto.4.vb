@@ -229,9 +229,9 @@ Partial Module GestionecambiProgetto
             '''''Aggiorna anche l'Area report IVA 1/1000
 
             sql = " update " & NomeContabilità & " set  "
-            ' This step is not idempotent. Each run over the same rows divides again, so 1500000
-            ' becomes 1.5 and then 0.0000015.
-            sql = sql & vbCrLf & " tassocambio = tassocambio/1000000"
+            ' The stored rate is the inverse of the multiplier F3, currency units per euro, so a
+            ' second run over the same rows writes the same rate.
+            sql = sql & vbCrLf & " tassocambio = 1/" & F3
             sql = sql & vbCrLf & " where "
             sql = sql & vbCrLf & " (ReportLocked =0 or ReportLocked is null) "
             sql = sql & vbCrLf & " and "

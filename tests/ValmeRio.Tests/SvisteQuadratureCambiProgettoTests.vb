@@ -82,4 +82,22 @@ Public Class SvisteQuadratureCambiProgettoTests
         End Try
         Assert.Equal(20D, CDec(Azienda.Sql(Ditta.Db, "select EuroDepositi from partitadoppia where NumeroTransazione = 8004").Rows(0)(0)))
     End Sub
+
+    ''' <summary>A KES entry of July 2024 of project 10000002 with rate 100 and a stored rate of 125
+    ''' shillings for July: the stored-period rates (Applica_MP) run twice leave its TassoCambio at
+    ''' 125 (each run divided the rate it had by a million).</summary>
+    <Fact>
+    Public Sub IlCambioDeiPeriodiNonSiDivideAOgniPassata()
+        Azienda.Sql(Ditta.Db, "insert into cambi (IdValuta, Inizio, Fine, Tasso, IdProgetto) values (1002, @p0, @p1, 125, 10000002)", New Date(2024, 7, 1), New Date(2024, 7, 31))
+        Azienda.Sql(Ditta.Db, "insert into partitadoppia (NumeroTransazione, IdSede, DataTransazione, DataReport, IdConto, IdValuta, IsoValuta, IdProgetto, idprogettorendiconto, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi, TassoCambio) values (8005, 1, @p0, @p0, 100, 1002, 'KES', 10000002, 10000002, 2500, 0, 25, 0, 100)", New Date(2024, 7, 10))
+        Azienda.Campo("VariabiliComuni", "Id_Progetto") = 10000002.0
+        Try
+            For i = 1 To 2
+                SuContabilita("Partitadoppia", Sub() Azienda.Chiama("GestionecambiProgetto", "Applica_MP", 1002.0, New Date(2024, 7, 1), New Date(2024, 7, 31), False, 0))
+            Next
+        Finally
+            Azienda.Campo("VariabiliComuni", "Id_Progetto") = 0.0
+        End Try
+        Assert.Equal(125D, CDec(Azienda.Sql(Ditta.Db, "select TassoCambio from partitadoppia where NumeroTransazione = 8005").Rows(0)(0)))
+    End Sub
 End Class
