@@ -99,8 +99,9 @@ Partial Module GestionecambiProgetto
         cn.Execute(sql)
 
 
-        ' The outer delete has no project filter. A FIFO row of any project survives only if its
-        ' IdOrigine matches a partitadoppia row of this project inside the range.
+        ' Only FIFO rows of this project inside the range are looked at, so the copies of other
+        ' projects and ranges stay. Such a row goes when its IdOrigine no longer matches a
+        ' partitadoppia row of this project inside the range.
         sql = " delete from partitadoppiaFiFo"
         sql = sql & vbCrLf & " where NOT exists ( select idtransazione from partitadoppia"
         sql = sql & vbCrLf & " where idtransazione=partitadoppiaFiFo.idorigine"
@@ -124,6 +125,8 @@ Partial Module GestionecambiProgetto
         sql = sql & StringaData(DataFine)
 
         sql = sql & vbCrLf & " )"
+        sql = sql & vbCrLf & " and idprogettorendiconto = " & C_Progetto
+        sql = sql & vbCrLf & " and " & If(Option5, "DataReport", "datatransazione") & " between " & StringaData(DataInizio) & " and " & StringaData(DataFine)
 
 
         cn.Execute(sql)

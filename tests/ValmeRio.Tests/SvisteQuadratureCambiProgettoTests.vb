@@ -100,4 +100,17 @@ Public Class SvisteQuadratureCambiProgettoTests
         End Try
         Assert.Equal(125D, CDec(Azienda.Sql(Ditta.Db, "select TassoCambio from partitadoppia where NumeroTransazione = 8005").Rows(0)(0)))
     End Sub
+
+    ''' <summary>FIFO copies of a KES entry of 2024 of project 10000002 and of one of 2023 of project
+    ''' 10000001: rebuilding the FIFO copy of project 10000001 for 2024 (InsertPDFiFo) keeps both
+    ''' (it deleted every FIFO row outside that project and range).</summary>
+    <Fact>
+    Public Sub LaCopiaFifoDiUnProgettoNonCancellaGliAltri()
+        For Each riga In {New Object() {8006, 10000002, New Date(2024, 3, 10)}, New Object() {8007, 10000001, New Date(2023, 3, 10)}}
+            Azienda.Sql(Ditta.Db, "insert into partitadoppia (NumeroTransazione, IdSede, DataTransazione, DataReport, IdConto, IdValuta, IsoValuta, IdProgetto, idprogettorendiconto, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi) values (@p0, 1, @p2, @p2, 100, 1002, 'KES', @p1, @p1, 1000, 0, 10, 0)", riga)
+            Azienda.Sql(Ditta.Db, "insert into partitadoppiaFiFo (IdOrigine, NumeroTransazione, IdSede, DataTransazione, DataReport, IdConto, IdValuta, idprogettorendiconto, ImportoDepositi, ImportoPrelievi) select IDTransazione, NumeroTransazione, IdSede, DataTransazione, DataReport, IdConto, IdValuta, idprogettorendiconto, ImportoDepositi, ImportoPrelievi from partitadoppia where NumeroTransazione = @p0", riga(0))
+        Next
+        SuContabilita("Partitadoppia", Sub() Azienda.Chiama("GestionecambiProgetto", "InsertPDFiFo", New Date(2024, 1, 1), New Date(2024, 12, 31), False, False, 10000001.0, 1002.0))
+        Assert.Equal(2, CInt(Azienda.Sql(Ditta.Db, "select count(*) from partitadoppiaFiFo where NumeroTransazione in (8006, 8007)").Rows(0)(0)))
+    End Sub
 End Class
