@@ -85,13 +85,16 @@ Partial Module GestionecambiProgetto
             sql = sql & vbCrLf & "  WHERE    "
             sql = sql & vbCrLf & "  (numerotransazione =" & rrcd2.Fields("numerotransazione").Value & ") "
             sql = sql & vbCrLf & "  AND (idSede = " & rrcd2.Fields("idsedelocale").Value & ") "
+            sql = sql & vbCrLf & "  AND NOT EXISTS (SELECT * FROM Uscite" & NomePc & " U WHERE U.idoriginefifo = PartitadoppiaFiFo.numerotransazionetemp) "
             RcdClone.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic, -1)
             Proporzione = 0
             If Not (RcdClone.EOF) Then
                 If Not (IsNt(RcdClone.Fields("dare").Value)) Then
                     ' Proporzione is the fraction of the envelope covered by this outflow: outflow
-                    ' amount over the envelope's summed FIFO deposits. For example, an outflow of
-                    ' 300 against deposits totalling 1200 gives 0.25.
+                    ' amount over the envelope's summed FIFO deposits not yet booked to an earlier
+                    ' outflow (each share booked below gets an Uscite row whose idoriginefifo is its
+                    ' numerotransazionetemp). For example, an outflow of 300 against deposits
+                    ' totalling 1200 gives 0.25, and a next one of 900 against the 900 left gives 1.
                     Proporzione = RIncassi.Fields("Uscite").Value / RcdClone.Fields("dare").Value
                 End If
             End If
@@ -106,6 +109,7 @@ Partial Module GestionecambiProgetto
             sql = sql & vbCrLf & "  WHERE    "
             sql = sql & vbCrLf & "  (numerotransazione =" & rrcd2.Fields("numerotransazione").Value & ") "
             sql = sql & vbCrLf & "  AND (idSede = " & rrcd2.Fields("idsedelocale").Value & ") "
+            sql = sql & vbCrLf & "  AND NOT EXISTS (SELECT * FROM Uscite" & NomePc & " U WHERE U.idoriginefifo = " & NomeContabilità & ".numerotransazionetemp) "
 
             ' These updates read rrcd2's first envelope row, so they must run before rrcd2 is
             ' closed and reopened.

@@ -92,13 +92,16 @@ Partial Module GestionecambiProgetto
 
             rrcd2.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
-            ' Proporzione is the outflow amount over the total deposits in the FIFO table for this
-            ' transaction. For example, 300 against 1200 gives 0.25. If the sum is null,
+            ' Proporzione is the outflow amount over the deposits in the FIFO table for this
+            ' transaction not yet booked to an earlier outflow (each share booked below gets an
+            ' Uscite row whose idoriginefifo is its numerotransazionetemp). For example, 300 against
+            ' 1200 gives 0.25, and a next 900 against the 900 left gives 1. If the sum is null,
             ' Proporzione stays 0.
             sql = "Select sum (ImportoDepositi) As dare from PartitadoppiaFiFo"
             sql = sql & vbCrLf & "  WHERE    "
             sql = sql & vbCrLf & "  (numerotransazione =" & rrcd2.Fields("numerotransazione").Value & ") "
             sql = sql & vbCrLf & "  AND (idSede = " & rrcd2.Fields("idsede").Value & ") "
+            sql = sql & vbCrLf & "  AND NOT EXISTS (SELECT * FROM Uscite" & NomePc & " U WHERE U.idoriginefifo = PartitadoppiaFiFo.numerotransazionetemp) "
 
             RcdClone.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
             Proporzione = 0
@@ -114,6 +117,7 @@ Partial Module GestionecambiProgetto
             sql = sql & vbCrLf & "  WHERE    "
             sql = sql & vbCrLf & "  (numerotransazione =" & rrcd2.Fields("numerotransazione").Value & ") "
             sql = sql & vbCrLf & "  AND (idSede = " & rrcd2.Fields("idsede").Value & ") "
+            sql = sql & vbCrLf & "  AND NOT EXISTS (SELECT * FROM Uscite" & NomePc & " U WHERE U.idoriginefifo = " & NomeContabilità & ".numerotransazionetemp) "
 
             ' Links the outflow's FIFO rows to the purchase's cost transaction and site. This must
             ' run before rrcd2 is closed, because the values come from the purchase row.

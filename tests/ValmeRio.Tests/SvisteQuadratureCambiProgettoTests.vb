@@ -4,7 +4,8 @@ Imports Xunit
 ''' Slips in the balancing of the exchange-rate jobs (GestionecambiProgetto): the
 ''' report-column balance (ControllaQuadratura) and the euro rounding (ControllaArrotondamento) on
 ''' the ledger that NomeContabilità names, as the budget report of the extra ledger sets it; and the
-''' euro-to-report copy of the NGO analysis (ControllaArrotondamentoSoloDare_Avere).
+''' euro-to-report copy of the NGO analysis (ControllaArrotondamentoSoloDare_Avere). Also the
+''' stored-period rates (Applica_MP) and the FIFO jobs (InsertPDFiFo, BusteFiFo, AcquistiFiFo).
 ''' </summary>
 Public Class SvisteQuadratureCambiProgettoTests
     Inherits Contabilita
@@ -112,5 +113,48 @@ Public Class SvisteQuadratureCambiProgettoTests
         Next
         SuContabilita("Partitadoppia", Sub() Azienda.Chiama("GestionecambiProgetto", "InsertPDFiFo", New Date(2024, 1, 1), New Date(2024, 12, 31), False, False, 10000001.0, 1002.0))
         Assert.Equal(2, CInt(Azienda.Sql(Ditta.Db, "select count(*) from partitadoppiaFiFo where NumeroTransazione in (8006, 8007)").Rows(0)(0)))
+    End Sub
+
+    ''' <summary>The workstation's outflow table of the FIFO matching (as CalcolaCambiFiFo makes it)
+    ''' with payment transaction numero split into two outflows, 300 shillings at 100 a euro and
+    ''' 900 at 150; and the cost posting numero - 1 of 1200 shillings on accounts 300 and 310, as
+    ''' its FIFO copy.</summary>
+    Private Sub DueUsciteFifo(nomePc As String, numero As Integer)
+        Dim db = Ditta.Db
+        Azienda.Campo("ApriDbSede", "NomePc") = nomePc
+        Azienda.Sql(db, "create table Uscite" & nomePc & " (Idautonumber int not null identity(1,1), Data smalldatetime not null, IdOrigine int not null, IdOrigineFiFo int not null, numerotransazione int not null, idsede int not null, idValuta int not null, Definito bit not null default 0, idConto int not null, idContoCp int not null default 0, Entrate decimal(18,2) not null default 0, EntrateEuro decimal(18,2) not null default 0, Uscite decimal(18,2) not null default 0, UsciteEuro decimal(18,2) not null default 0, Tasso decimal(18,6) not null default 0, TassoResiduo decimal(18,6) not null default 0, Residuo decimal(18,2) not null default 0, ResiduoEuro decimal(18,2) not null default 0, IsoValuta nvarchar(5) null, Description nvarchar(255) null, Fatto bit not null default 0)")
+        Azienda.Sql(db, "insert into Uscite" & nomePc & " (Data, IdOrigine, IdOrigineFiFo, numerotransazione, idsede, idValuta, idConto, Uscite, UsciteEuro) values (@p0, 0, 601, @p2, 1, 1002, 100, 300, 3), (@p1, 0, 602, @p2, 1, 1002, 100, 900, 6)", New Date(2024, 9, 1), New Date(2024, 9, 2), numero)
+        Azienda.Sql(db, "insert into partitadoppiaFiFo (IdOrigine, NumeroTransazioneTemp, NumeroTransazione, IdSede, DataTransazione, DataReport, IdConto, IdValuta, idprogettorendiconto, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi, Definito) values (9001, '600', @p1, 1, @p0, @p0, 300, 1002, 10000001, 1200, 0, 0, 0, 0), (9002, '600', @p1, 1, @p0, @p0, 310, 1002, 10000001, 0, 1200, 0, 0, 0)", New Date(2024, 8, 31), numero - 1)
+    End Sub
+
+    ''' <summary>The debit shares of the FIFO copy of the cost posting numero, as amount:euro.</summary>
+    Private Function QuoteFifo(numero As Integer) As String
+        Dim t = Azienda.Sql(Ditta.Db, "select ImportoDepositi, EuroDepositi from partitadoppiaFiFo where NumeroTransazione = @p0 and ImportoDepositi <> 0 order by ImportoDepositi", numero)
+        Return String.Join(" ", t.Rows.Cast(Of DataRow).Select(Function(r) CDec(r(0)).ToString("0.##") & ":" & CDec(r(1)).ToString("0.##")))
+    End Function
+
+    ''' <summary>A payslip's cost posting of 1200 shillings whose payment the FIFO matching split into
+    ''' two outflows, 300 at 100 shillings a euro and 900 at 150: the payslips' FIFO step
+    ''' (BusteFiFo) books 300 of the cost for 3 euro and 900 for 6 euro (the second outflow split
+    ''' the first one's share again, against the whole 1200).</summary>
+    <Fact>
+    Public Sub LaSecondaUscitaDiUnaBustaNonRidivideLaQuotaGiaScritta()
+        DueUsciteFifo("ProvaBuste", 8011)
+        Azienda.Sql(Ditta.Db, "insert into bustetesta (IdBusta, NumeroTransazione, idSedeLocale, IdSede) values (8010, 8010, 1, 1)")
+        Azienda.Sql(Ditta.Db, "insert into BusteTestaPagamento (IdBusta, numerotransazione, idSedeLocale) values (8010, 8011, 1)")
+        SuContabilita("partitadoppiafifo", Sub() Azienda.Chiama("GestionecambiProgetto", "BusteFiFo", New Date(2024, 1, 1), New Date(2024, 12, 31), False, False, 10000001.0, 1002.0))
+        Assert.Equal("300:3 900:6", QuoteFifo(8010))
+    End Sub
+
+    ''' <summary>The same with a purchase of 1200 shillings: the purchases' FIFO step (AcquistiFiFo)
+    ''' books 300 for 3 euro and 900 for 6 euro (the second outflow split the first one's share
+    ''' again).</summary>
+    <Fact>
+    Public Sub LaSecondaUscitaDiUnAcquistoNonRidivideLaQuotaGiaScritta()
+        DueUsciteFifo("ProvaAcquisti", 8021)
+        Azienda.Sql(Ditta.Db, "insert into Acquisti (IdAcquisto, NumeroTransazione, IdSede) values (8020, 8020, 1)")
+        Azienda.Sql(Ditta.Db, "insert into AcquistiPagamenti (IdAcquisto, numerotransazione, idsede) values (8020, 8021, 1)")
+        SuContabilita("partitadoppiafifo", Sub() Azienda.Chiama("GestionecambiProgetto", "AcquistiFiFo", New Date(2024, 1, 1), New Date(2024, 12, 31), False, False, 10000001.0, 1002.0))
+        Assert.Equal("300:3 900:6", QuoteFifo(8020))
     End Sub
 End Class
