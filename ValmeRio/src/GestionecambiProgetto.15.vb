@@ -259,9 +259,9 @@ ERR_Gestion_cambiDati:
     End Sub
 
     ''' <summary>
-    ''' Gives each transaction number that has no temporary number (null or 0) the next value of
-    ''' NumFifo. NumFifo is module-level and is not reset here. For example, three transactions get
-    ''' 1, 2, 3, and a later call with two more gives 4, 5.
+    ''' Gives each transaction (number and office) that has no temporary number (null or 0) the
+    ''' next value of NumFifo. NumFifo is module-level and is not reset here. For example, three
+    ''' transactions get 1, 2, 3, and a later call with two more gives 4, 5.
     ''' </summary>
     Public Sub AggiornaNumFifo(ByRef DataInizio As Date, ByRef DataFine As Date, ByRef Check2 As Boolean, ByRef Option5 As Boolean _
                             , ByRef C_Progetto As Double, ByRef C_Valuta As Double)
@@ -273,16 +273,16 @@ ERR_Gestion_cambiDati:
             NumFifo = 0
         End If
 
-        sql = "select numerotransazione from partitadoppiafifo "
+        sql = "select numerotransazione, idsede from partitadoppiafifo "
         sql = sql & vbCrLf & " where (numerotransazionetemp is null or numerotransazionetemp = 0 ) "
         sql = sql & vbCrLf & " and idprogettorendiconto=" & C_Progetto
-        sql = sql & vbCrLf & " group by numerotransazione"
+        sql = sql & vbCrLf & " group by numerotransazione, idsede"
         RR.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         Do While Not RR.EOF
             NumFifo = NumFifo + 1
-            ' The update filters on numerotransazione and project. Every FIFO row of this project
-            ' with that number gets the value.
-            sql = "update partitadoppiafifo set numerotransazionetemp = " & NumFifo & " where numerotransazione = " & RR!numerotransazione & " and idprogettorendiconto=" & C_Progetto
+            ' The update filters on numerotransazione, office and project. Every FIFO row of this
+            ' project with that number and office gets the value.
+            sql = "update partitadoppiafifo set numerotransazionetemp = " & NumFifo & " where numerotransazione = " & RR!numerotransazione & " and idsede = " & RR!idsede & " and idprogettorendiconto=" & C_Progetto
             cn.Execute(sql)
             RR.MoveNext()
         Loop

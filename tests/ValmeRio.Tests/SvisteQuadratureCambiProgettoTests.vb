@@ -5,7 +5,8 @@ Imports Xunit
 ''' report-column balance (ControllaQuadratura) and the euro rounding (ControllaArrotondamento) on
 ''' the ledger that NomeContabilità names, as the budget report of the extra ledger sets it; and the
 ''' euro-to-report copy of the NGO analysis (ControllaArrotondamentoSoloDare_Avere). Also the
-''' stored-period rates (Applica_MP) and the FIFO jobs (InsertPDFiFo, BusteFiFo, AcquistiFiFo).
+''' stored-period rates (Applica_MP) and the FIFO jobs (InsertPDFiFo, AggiornaNumFifo, BusteFiFo,
+''' AcquistiFiFo).
 ''' </summary>
 Public Class SvisteQuadratureCambiProgettoTests
     Inherits Contabilita
@@ -156,5 +157,15 @@ Public Class SvisteQuadratureCambiProgettoTests
         Azienda.Sql(Ditta.Db, "insert into AcquistiPagamenti (IdAcquisto, numerotransazione, idsede) values (8020, 8021, 1)")
         SuContabilita("partitadoppiafifo", Sub() Azienda.Chiama("GestionecambiProgetto", "AcquistiFiFo", New Date(2024, 1, 1), New Date(2024, 12, 31), False, False, 10000001.0, 1002.0))
         Assert.Equal("300:3 900:6", QuoteFifo(8020))
+    End Sub
+
+    ''' <summary>FIFO copies of two postings of project 10000002 with the same number 8030, one of the
+    ''' head office and one of office 2: the FIFO numbering (AggiornaNumFifo) gives each its own
+    ''' lot number (both took the same one, so they were matched and converted as one).</summary>
+    <Fact>
+    Public Sub DuePartiteConLoStessoNumeroInSediDiverseHannoLottiDiversi()
+        Azienda.Sql(Ditta.Db, "insert into partitadoppiaFiFo (IdOrigine, NumeroTransazione, IdSede, DataTransazione, DataReport, IdConto, IdValuta, idprogettorendiconto, ImportoDepositi, ImportoPrelievi) values (9031, 8030, 1, @p0, @p0, 100, 1002, 10000002, 500, 0), (9032, 8030, 2, @p0, @p0, 110, 1002, 10000002, 700, 0)", New Date(2024, 10, 10))
+        SuContabilita("Partitadoppia", Sub() Azienda.Chiama("GestionecambiProgetto", "AggiornaNumFifo", New Date(2024, 1, 1), New Date(2024, 12, 31), False, False, 10000002.0, 1002.0))
+        Assert.Equal(2, CInt(Azienda.Sql(Ditta.Db, "select count(distinct NumeroTransazioneTemp) from partitadoppiaFiFo where NumeroTransazione = 8030").Rows(0)(0)))
     End Sub
 End Class
