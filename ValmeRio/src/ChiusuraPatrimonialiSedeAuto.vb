@@ -1378,8 +1378,11 @@ Prima:
         Call EseguiSqlComm(sql)
 
         On Error GoTo Errore
+        ' Saldo is the account's euro balance that Ridimensiona shows; the work table has no such
+        ' column, so it is worked out here the same way.
         sql = "Update " & NomeTabella
-        sql = sql & vbCrLf & " set spunta = 1 where saldo =0 "
+        sql = sql & vbCrLf & " set spunta = 1 where (Select sum(Eurodepositi-Europrelievi) from Partitadoppia where idconto =" & NomeTabella & ".idconto"
+        sql = sql & vbCrLf & "   and datatransazione between " & StringaData(Id_DataEsercizio) & " and " & StringaData(Data.Text) & ") =0 "
         Call EseguiSqlComm(sql)
 
 

@@ -4,7 +4,7 @@ Imports Xunit
 ''' <summary>
 ''' Slips in the closing of the balance-sheet accounts (ChiusuraPatrimoniali): the
 ''' totals of an account with nothing on the NGO and a closing (Command10) run with no
-''' registration date.
+''' registration date; and in the closing of the balances by office (ChiusuraPatrimonialiSedeAuto).
 ''' The account, a cash account, holds 500 on the Nairobi project and 300 on a second project of
 ''' Nairobi, and nothing on the NGO.
 ''' </summary>
@@ -59,5 +59,31 @@ Public Class SvisteChiusuraPatrimonialiTests
         Controllo(f, "Descrizione").Text = "Chiusura 740"
         Controllo(f, "DataReg").Text = ""
         Assert.Contains(CStr(Azienda.Chiama("ModuleTraduzioni", "S_WrongDate")), Clic(f, "Command10"))
+    End Sub
+
+    ''' <summary>Closing by office (ChiusuraPatrimonialiSedeAuto), work table rebuilt (Command9) for
+    ''' 2024: the Roma-Nairobi row of an account whose balance nets to zero comes ticked, that of an
+    ''' account still holding 100 does not (the tick looked for a saldo column the table lacks, and
+    ''' nothing was ticked).</summary>
+    <Fact>
+    Public Sub IlContoConSaldoZeroSiSpuntaDaSolo()
+        Const Conti = "insert into conti (IdConto, NomeConto, ContoReport, IdChiave, IdProgetto, IdGruppoCoge, idgruppi, IdMastro, IDTipoConto) values (@p0, @p1, @p2, @p2, 10000001, 31, 'C.IV.1', 3, 1)"
+        Azienda.Sql(Ditta.Db, Conti, 750, "Cassa 750", "C.IV.2.750")
+        Azienda.Sql(Ditta.Db, Conti, 760, "Cassa 760", "C.IV.2.760")
+        Const Riga = "insert into partitadoppia (NumeroTransazione, IdSede, DataTransazione, DataReport, IDConto, IdGruppo, IDContatto, IdProgetto, idprogettorendiconto, IdSedeCompetenza, IdSedeAmm, IdValuta, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi, DValuta, AValuta) values (@p0, 1, @p1, @p1, @p2, 31, 0, 10000001, 10000001, @p3, 1, 1001, @p4, @p5, @p4, @p5, 0, 0)"
+        Azienda.Sql(Ditta.Db, Riga, 7501, New Date(2024, 5, 10), 750, 2, 200, 0)
+        Azienda.Sql(Ditta.Db, Riga, 7502, New Date(2024, 5, 11), 750, 1, 0, 200)
+        Azienda.Sql(Ditta.Db, Riga, 7503, New Date(2024, 5, 10), 760, 2, 100, 0)
+        Dim esercizio = Azienda.Campo("Funzioni_datadefinitiva", "Id_DataEsercizio")
+        Azienda.Campo("Funzioni_datadefinitiva", "Id_DataEsercizio") = New Date(2024, 1, 1)
+        Try
+            Dim f = Apri("ChiusuraPatrimonialiSedeAuto")
+            Controllo(f, "Data").Text = "31/12/2024"
+            Clic(f, "Command9")
+        Finally
+            Azienda.Campo("Funzioni_datadefinitiva", "Id_DataEsercizio") = esercizio
+        End Try
+        Dim tabella = "[ChiusuraAutoOng" & Environment.MachineName.Split("."c)(0) & "]"
+        Assert.Equal({"750:True", "760:False"}, Azienda.Sql(Ditta.Db, "select IDConto, Spunta from " & tabella & " where IDConto in (750, 760) order by IDConto").Rows.Cast(Of DataRow).Select(Function(r) r(0) & ":" & CStr(r(1))))
     End Sub
 End Class
