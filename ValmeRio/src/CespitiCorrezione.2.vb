@@ -10,6 +10,7 @@ Partial Class CespitiCorrezione
     ''' credit to the accumulated-depreciation account, then a debit to the expense account.
     ''' </summary>
     Private Sub Registra_PnAmm()
+        Dim InTransazione As Boolean = False
         ' A negative or unset transaction number gets a new one from the series. Otherwise the
         ' existing number is reused and its old lines are deleted first, so registering again
         ' replaces the pair instead of adding a second one.
@@ -25,7 +26,10 @@ Partial Class CespitiCorrezione
             Else
                 iii = N_transizione
                 ' The delete uses Sede_Passaggio, so it must still hold the site the transaction
-                ' was first recorded under.
+                ' was first recorded under. The delete and the rewrite share one transaction, so a
+                ' rewrite that fails leaves the old lines in place.
+                cn.BeginTrans()
+                InTransazione = True
                 sql = "delete from PartitaDoppia where numerotransazione =" & iii & " and idsede = " & Sede_Passaggio
                 EseguiSqlComm(sql)
             End If
@@ -192,10 +196,12 @@ Partial Class CespitiCorrezione
         rrcd4.Fields("IsoValuta").Value = F_ValutaIso(F_ValutaReport(rrcd4.Fields("idprogettorendiconto").Value))
         rrcd4.Fields("TassoCambio").Value = (1 * 1) / (F_TassoRendiconto(StringaValuta(rrcd4.Fields("IdValuta").Value), rrcd4.Fields("DataReport").Value, rrcd4.Fields("idprogettorendiconto").Value))
         rrcd4.Update()
+        If InTransazione Then cn.CommitTrans() : InTransazione = False
         Finally
             ' Closing here, whether or not both updates completed, leaves rrcd4 free to be opened again on the next call.
             If rrcd4.EditMode <> EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
             rrcd4.Close()
+            If InTransazione Then cn.RollbackTrans()
         End Try
 
     End Sub

@@ -4,6 +4,7 @@ Partial Friend Class CespitiCorrezione
     Private Sub Registra_PN()
         ' A negative number in N_pn means the entry is new. A new number is assigned from whatever
         ' iii holds after the call, and the entry is booked to the global office.
+        Dim InTransazione As Boolean = False
         If N_pn.Text < 0 Then
             AggiornaProgressivoPrimaNotaserie(iii)
             Sede_Passaggio = Id_SedeGlobale
@@ -11,7 +12,11 @@ Partial Friend Class CespitiCorrezione
         Else
             ' For an existing entry, all its rows for this office are deleted first and both lines
             ' are written again. Saving twice therefore replaces the entry instead of doubling it.
+            ' The delete and the rewrite share one transaction, so a rewrite that fails leaves the
+            ' old rows in place.
             iii = N_pn.Text
+            cn.BeginTrans()
+            InTransazione = True
             sql = "delete from PartitaDoppia where numerotransazione =" & iii & " and idsede = " & Sede_Passaggio
             EseguiSqlComm(sql)
         End If
@@ -227,11 +232,13 @@ Partial Friend Class CespitiCorrezione
 
 
         rrcd4.Close()
+        If InTransazione Then cn.CommitTrans() : InTransazione = False
         Finally
             If rrcd4.State = ADODB.ObjectStateEnum.adStateOpen Then
                 If rrcd4.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
                 rrcd4.Close()
             End If
+            If InTransazione Then cn.RollbackTrans()
         End Try
     End Sub
 

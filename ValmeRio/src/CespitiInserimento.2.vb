@@ -7,6 +7,7 @@ Partial Class CespitiInserimento
     ''' not negative, that number's lines for this site are replaced rather than added to.
     ''' </summary>
     Private Sub Registra_PN()
+        Dim InTransazione As Boolean = False
         If IsNt(N_pn.Text) = True Then
             ' iii is expected to hold the newly assigned number after this call. It is written
             ' back to N_pn so a later save reuses it instead of taking another one.
@@ -22,7 +23,10 @@ Partial Class CespitiInserimento
                 iii = CDbl(N_pn.Text)
                 Sede_Passaggio = Id_SedeGlobale
                 ' Deleting first means saving again rewrites the pair instead of leaving duplicate
-                ' lines under the same number.
+                ' lines under the same number. The delete and the rewrite share one transaction, so
+                ' a rewrite that fails leaves the old lines in place.
+                cn.BeginTrans()
+                InTransazione = True
                 sql = "delete from PartitaDoppia where numerotransazione =" & iii & " and idsede = " & Sede_Passaggio
                 EseguiSqlComm(sql)
             End If
@@ -31,6 +35,7 @@ Partial Class CespitiInserimento
         ' This is opened only to get a keyset recordset that AddNew can use for both lines.
         sql = "select * from PartitaDoppia where idtransazione =0"
         rrcd4.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+        Try
         rrcd4.AddNew()
 
         rrcd4.Fields("IdValuta").Value = C_Valuta
@@ -207,6 +212,15 @@ Partial Class CespitiInserimento
         rrcd4.Update()
         ' Both lines share this recordset, so it is closed only after the second Update.
         rrcd4.Close()
+        If InTransazione Then cn.CommitTrans() : InTransazione = False
+        Finally
+            ' A failed line leaves rrcd4 free to be opened again on the next save.
+            If rrcd4.State = ADODB.ObjectStateEnum.adStateOpen Then
+                If rrcd4.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
+                rrcd4.Close()
+            End If
+            If InTransazione Then cn.RollbackTrans()
+        End Try
 
     End Sub
 
