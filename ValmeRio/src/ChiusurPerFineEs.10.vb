@@ -201,12 +201,12 @@ Inizio:
 		cn.Execute(sql)
 		
 		' Every row is reset to 0 first, so only the rows matched by the next update end up marked
-		' 1.
+		' -1, the mark the two updates below select on.
 		sql = "update PartitaDoppiaDiffCambi" & NomePc & " set definito = 0 "
 		
 		cn.Execute(sql)
 		
-		sql = "update PartitaDoppiaDiffCambi" & NomePc & " set definito = 1 where "
+		sql = "update PartitaDoppiaDiffCambi" & NomePc & " set definito = -1 where "
 		
 		sql = sql & " (idconto =" & Id_contoDiffCambioA
 		sql = sql & " or "
