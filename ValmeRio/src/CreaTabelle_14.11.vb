@@ -2,8 +2,8 @@ Partial Module CreaTabelle_14
 
 
     ''' <summary>
-    ''' Turns IDENTITY_INSERT off for user tables in two passes. The first pass uses a stored
-    ''' procedure built from the catalog and covers every table that has an identity column. The
+    ''' Turns IDENTITY_INSERT off for user tables in two passes. The first pass builds its
+    ''' statements from the catalog and covers every table that has an identity column. The
     ''' second pass names each table listed below. A failing statement does not stop the rest, so
     ''' the method always runs to the end and reports no error to its caller.
     ''' </summary>
@@ -50,6 +50,9 @@ Partial Module CreaTabelle_14
         ' A procedure name sent as the whole batch is executed as a call, so no EXEC keyword is
         ' needed.
         cn.Execute("SpegniIdInsert")
+        ' A SET run inside the procedure is undone when the procedure returns, so the statements it
+        ' builds are also fetched and run here, where they last for the session of cn.
+        cn.Execute(cn.Execute("Select CAST((Select 'SET IDENTITY_INSERT ' + QUOTENAME(OBJECT_SCHEMA_NAME(t.object_id)) + '.' + QUOTENAME(t.name) + ' OFF' + CHAR(10) FROM sys.columns c JOIN sys.tables t On t.object_id = c.object_id WHERE c.is_identity = 1 ORDER BY 1 For XML PATH('')) AS NVARCHAR(MAX))").Fields(0).Value)
 
 
         ' Each table is also switched off by name. A name missing from the database, or a table

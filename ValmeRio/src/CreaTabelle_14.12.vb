@@ -2,10 +2,10 @@ Partial Module CreaTabelle_14
 
 
     ''' <summary>
-    ''' Turns IDENTITY_INSERT off for every table with an identity column, first through a generated
-    ''' procedure and then by an explicit list. Nothing is returned and no error reaches the caller,
-    ''' so the caller cannot tell whether any step worked. If cn is not open, every Execute fails
-    ''' and is skipped, and nothing happens.
+    ''' Turns IDENTITY_INSERT off for every table with an identity column, first through statements
+    ''' generated from the catalog and then by an explicit list. Nothing is returned and no error
+    ''' reaches the caller, so the caller cannot tell whether any step worked. If cn is not open,
+    ''' every Execute fails and is skipped, and nothing happens.
     ''' </summary>
     Public Sub AzzeraIITutte()
 
@@ -49,6 +49,9 @@ Partial Module CreaTabelle_14
         ' A batch made only of a procedure name runs that procedure, because EXEC may be left out
         ' when the call is the first statement of the batch.
         cn.Execute("SpegniIdInsert")
+        ' A SET run inside the procedure is undone when the procedure returns, so the statements it
+        ' builds are also fetched and run here, where they last for the session of cn.
+        cn.Execute(cn.Execute("Select CAST((Select 'SET IDENTITY_INSERT ' + QUOTENAME(OBJECT_SCHEMA_NAME(t.object_id)) + '.' + QUOTENAME(t.name) + ' OFF' + CHAR(10) FROM sys.columns c JOIN sys.tables t On t.object_id = c.object_id WHERE c.is_identity = 1 ORDER BY 1 For XML PATH('')) AS NVARCHAR(MAX))").Fields(0).Value)
 
         ' The statements below act only on the session of cn. The names are unqualified, so each
         ' one resolves against that session's default schema. Setting OFF on a table that is

@@ -24,6 +24,9 @@ Partial Module CreaTabelle_14
         cn_Synchro.Execute(sql)
 
         cn_Synchro.Execute("SpegniIdInsert")
+        ' A SET run inside the procedure is undone when the procedure returns, so the statements it
+        ' builds are also fetched and run here, where they last for the session of cn_Synchro.
+        cn_Synchro.Execute(cn_Synchro.Execute("Select CAST((Select 'SET IDENTITY_INSERT ' + QUOTENAME(OBJECT_SCHEMA_NAME(t.object_id)) + '.' + QUOTENAME(t.name) + ' OFF' + CHAR(10) FROM sys.columns c JOIN sys.tables t On t.object_id = c.object_id WHERE c.is_identity = 1 ORDER BY 1 For XML PATH('')) AS NVARCHAR(MAX))").Fields(0).Value)
 
         Exit Sub
 
