@@ -68,6 +68,7 @@ Public Class SvisteFunzioniBudgetTests
         Dim prima = filtri.Select(Function(n) Azienda.Campo("VariabiliComuni", n)).ToArray()
         Dim giorni = Enumerable.Repeat(New Date(2024, 1, 1), 21).ToArray()
         Try
+            Azienda.Campo("VariabiliComuni", "Id_Progetto") = 0.0
             Azienda.Campo("VariabiliComuni", "Id_Valuta") = 1002.0
             Azienda.Campo("VariabiliComuni", "NomeContabilità") = "Partitadoppia"
             Azienda.ModaliChiuse(Sub() Azienda.Chiama("FunzioniXlsBudget", "EsportaStTemplateBudget", 0, giorni(0), New Date(2024, 12, 31), giorni(0), New Date(2024, 12, 31), CShort(0), 0, "KES", "BudgetXls40", False, giorni))
