@@ -130,7 +130,7 @@ Friend Class CambiTabella
 
             SalvaQualeCambioProgetto(C_Progetto, 3)
 
-            SalvaDataCambiProgetto(Id_Progetto, Option51, Check2)
+            SalvaDataCambiProgetto(C_Progetto, Option51, Check2)
 
 
             cn.Execute("UPDATE CambiFissi Set  idSedeLocale = " & Id_SedeGlobale & " WHERE IdProgetto=" & C_Progetto)
@@ -164,6 +164,7 @@ Friend Class CambiTabella
     Private Sub Command3_Click(ByVal eventSender As Object, ByVal eventArgs As System.EventArgs) Handles Command3.Click
 
         If IsNt(DataGrid1.Rows.Count) Then Exit Sub
+        PosDgv1 = DataGrid1.CurrentRow.Index
 
 
         Dim nt As Boolean

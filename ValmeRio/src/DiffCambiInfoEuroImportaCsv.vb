@@ -134,6 +134,10 @@ prosegui:
         If IsNt(CValuta.Text) = True Then
             Exit Sub
         End If
+        If Not DataGrid1.Columns.Contains(CValuta.Text) Or Not DataGrid1.Columns.Contains(CTasso.Text) Then
+            MsgBox(S_WrongSelectio)
+            Exit Sub
+        End If
         CmdPlay_Click(Me)
         ' All rates stored for this start date are deleted first, so the import replaces them. The
         ' per-row lookup below then normally finds nothing and adds a new row.
@@ -147,7 +151,7 @@ prosegui:
             ' them, because their KeyPress handlers add the "Col" prefix.
             ValoreControllo = IsNt(DataGrid1.Item(CValuta.Text, C_rig).Value) = False
             Dim verifica_validita As Object
-            verifica_validita = LCase(DataGrid1.Item(CValuta.Text, C_rig).Value)
+            verifica_validita = LCase(DataGrid1.Item(CValuta.Text, C_rig).Value & "")
             ' Like "eur*" on the lowercased code skips every code starting with "eur", in any
             ' case, not only an exact "EUR".
             If ValoreControllo And Not verifica_validita Like "eur*" Then

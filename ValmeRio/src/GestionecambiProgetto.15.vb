@@ -99,8 +99,9 @@ Partial Module GestionecambiProgetto
         cn.Execute(sql)
 
 
-        ' The outer delete has no project filter. A FIFO row of any project survives only if its
-        ' IdOrigine matches a partitadoppia row of this project inside the range.
+        ' Only FIFO rows of this project inside the range are looked at, so the copies of other
+        ' projects and ranges stay. Such a row goes when its IdOrigine no longer matches a
+        ' partitadoppia row of this project inside the range.
         sql = " delete from partitadoppiaFiFo"
         sql = sql & vbCrLf & " where NOT exists ( select idtransazione from partitadoppia"
         sql = sql & vbCrLf & " where idtransazione=partitadoppiaFiFo.idorigine"
@@ -124,6 +125,8 @@ Partial Module GestionecambiProgetto
         sql = sql & StringaData(DataFine)
 
         sql = sql & vbCrLf & " )"
+        sql = sql & vbCrLf & " and idprogettorendiconto = " & C_Progetto
+        sql = sql & vbCrLf & " and " & If(Option5, "DataReport", "datatransazione") & " between " & StringaData(DataInizio) & " and " & StringaData(DataFine)
 
 
         cn.Execute(sql)
@@ -256,9 +259,9 @@ ERR_Gestion_cambiDati:
     End Sub
 
     ''' <summary>
-    ''' Gives each transaction number that has no temporary number (null or 0) the next value of
-    ''' NumFifo. NumFifo is module-level and is not reset here. For example, three transactions get
-    ''' 1, 2, 3, and a later call with two more gives 4, 5.
+    ''' Gives each transaction (number and office) that has no temporary number (null or 0) the
+    ''' next value of NumFifo. NumFifo is module-level and is not reset here. For example, three
+    ''' transactions get 1, 2, 3, and a later call with two more gives 4, 5.
     ''' </summary>
     Public Sub AggiornaNumFifo(ByRef DataInizio As Date, ByRef DataFine As Date, ByRef Check2 As Boolean, ByRef Option5 As Boolean _
                             , ByRef C_Progetto As Double, ByRef C_Valuta As Double)
@@ -270,16 +273,16 @@ ERR_Gestion_cambiDati:
             NumFifo = 0
         End If
 
-        sql = "select numerotransazione from partitadoppiafifo "
+        sql = "select numerotransazione, idsede from partitadoppiafifo "
         sql = sql & vbCrLf & " where (numerotransazionetemp is null or numerotransazionetemp = 0 ) "
         sql = sql & vbCrLf & " and idprogettorendiconto=" & C_Progetto
-        sql = sql & vbCrLf & " group by numerotransazione"
+        sql = sql & vbCrLf & " group by numerotransazione, idsede"
         RR.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         Do While Not RR.EOF
             NumFifo = NumFifo + 1
-            ' The update filters on numerotransazione and project. Every FIFO row of this project
-            ' with that number gets the value.
-            sql = "update partitadoppiafifo set numerotransazionetemp = " & NumFifo & " where numerotransazione = " & RR!numerotransazione & " and idprogettorendiconto=" & C_Progetto
+            ' The update filters on numerotransazione, office and project. Every FIFO row of this
+            ' project with that number and office gets the value.
+            sql = "update partitadoppiafifo set numerotransazionetemp = " & NumFifo & " where numerotransazione = " & RR!numerotransazione & " and idsede = " & RR!idsede & " and idprogettorendiconto=" & C_Progetto
             cn.Execute(sql)
             RR.MoveNext()
         Loop
