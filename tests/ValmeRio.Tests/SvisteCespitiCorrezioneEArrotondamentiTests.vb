@@ -15,18 +15,7 @@ Public Class SvisteCespitiCorrezioneEArrotondamentiTests
 
     ''' <summary>Clicks a button answering Yes to the questions it asks.</summary>
     Private Shared Sub ClicSi(f As Form, bottone As String)
-        Dim si As New Timer With {.Interval = 100}
-        AddHandler si.Tick, Sub()
-                                For Each m As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                    If m.GetType().Name = "MessageBoxForm" Then m.DialogResult = DialogResult.Yes : m.Close()
-                                Next
-                            End Sub
-        si.Start()
-        Try
-            Azienda.Evento(Controllo(f, bottone), "OnClick", EventArgs.Empty)
-        Finally
-            si.Dispose()
-        End Try
+        BudgetCambiTxtTests.Dialoghi(Sub() Azienda.Evento(Controllo(f, bottone), "OnClick", EventArgs.Empty), {}, Enumerable.Repeat(DialogResult.Yes, 9).ToArray())
     End Sub
 
     ''' <summary>Year-end closing (ChiusurPerFineEs), roundings' page: the work table built
