@@ -218,10 +218,9 @@ Partial Friend Class PagamentiEmissione2
         PosDgv1 = DataGrid1.CurrentRow.Index
         If KeyCode = System.Windows.Forms.Keys.Z Then
             On Error Resume Next
-            ' This UPDATE has no WHERE clause, so every row of FornitoriEmettiPagamenti is marked
-            ' for issue, whatever its batch. FornitoriPreparaPagamenti is left unchanged, unlike
-            ' the single-row click.
-            sql = "update FornitoriEmettiPagamenti set emetti = 1 "
+            ' Every row of this batch is marked for issue. FornitoriPreparaPagamenti is left
+            ' unchanged, unlike the single-row click.
+            sql = "update FornitoriEmettiPagamenti set emetti = 1 where numerodistinta = " & Id_Distinta
             EseguiSqlComm(sql)
             On Error Resume Next
             Call Ridimensiona()
@@ -230,9 +229,8 @@ Partial Friend Class PagamentiEmissione2
         End If
         If KeyCode = System.Windows.Forms.Keys.X Then
             On Error Resume Next
-            ' This has the same scope as the Z key: it clears Emetti on every row of the table,
-            ' not only this batch's rows.
-            sql = "update FornitoriEmettiPagamenti set emetti = 0 "
+            ' This has the same scope as the Z key: it clears Emetti on every row of this batch.
+            sql = "update FornitoriEmettiPagamenti set emetti = 0 where numerodistinta = " & Id_Distinta
             EseguiSqlComm(sql)
             On Error Resume Next
             Call Ridimensiona()

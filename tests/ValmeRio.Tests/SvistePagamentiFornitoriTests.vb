@@ -52,4 +52,27 @@ Public Class SvistePagamentiFornitoriTests
         Dim c = Azienda.Sql(Ditta.Db, "select CCORRENTE, cin from contatti where IdContatto = 57").Rows(0)
         Assert.Equal("000099 X", String.Join(" ", c.ItemArray))
     End Sub
+
+    ''' <summary>The Z key in the payments' grid of a batch flags for issue the payments of that
+    ''' batch only: those of another batch stay unflagged.</summary>
+    <Fact>
+    Public Sub IlTastoZSegnaSoloLaDistintaAperta()
+        Azienda.Sql(Ditta.Db, "insert into contatti (IdContatto, NomeSocietà) values (9500, @p0)", "Fornitore 9500")
+        Azienda.Sql(Ditta.Db, "insert into FornitoriEmettiPagamenti (NumeroDistinta, IdFornitore, IDBanca, IdValuta, IdValutaOR, ImportoPagamento, Emetti, Pagato, Presentata) values (9502, 9500, 100, 1001, 1001, 50, 0, 0, 0), (9503, 9500, 100, 1001, 1001, 50, 0, 0, 0)")
+        Clic(Distinta(9502), "Command2")
+        Dim g = CType(Controllo(Azienda.Maschera("PagamentiEmissione2"), "DataGrid1"), DataGridView)
+        Azienda.ModaliChiuse(Sub() Azienda.Evento(g, "OnKeyUp", New KeyEventArgs(Keys.Z)))
+        Assert.Equal("9502:True 9503:False", String.Join(" ", Azienda.Sql(Ditta.Db, "select NumeroDistinta, Emetti from FornitoriEmettiPagamenti where NumeroDistinta in (9502, 9503) order by NumeroDistinta").Rows.Cast(Of DataRow).Select(Function(r) r(0) & ":" & r(1))))
+    End Sub
+
+    ''' <summary>Opens the list of batches (Scadenziario Command14) and picks batch numero with a
+    ''' double-click, as a user does; gives back the list.</summary>
+    Private Function Distinta(numero As Integer) As Form
+        Clic(Apri("Avvio_Scadenziario"), "Command14")
+        Dim d = Azienda.Maschera("PagamentiDistintaModifica")
+        Dim g = CType(Controllo(d, "DataGrid1"), DataGridView)
+        g.CurrentCell = g.Rows.Cast(Of DataGridViewRow).First(Function(r) CInt(r.Cells("NumeroDistinta").Value) = numero).Cells("NumeroDistinta")
+        Azienda.Evento(g, "OnDoubleClick", EventArgs.Empty)
+        Return d
+    End Function
 End Class
