@@ -272,7 +272,6 @@ Partial Friend Class PagamentiEmissione2
                 SalvaValore = ""
                 Exit Sub
             End If
-            Exit Sub
         End If
         ' Date columns take a separate path. They are saved with an UPDATE statement and leave
         ' before the generic save and RidimensionaCsv.

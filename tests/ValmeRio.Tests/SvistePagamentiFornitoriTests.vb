@@ -65,6 +65,20 @@ Public Class SvistePagamentiFornitoriTests
         Assert.Equal("9502:True 9503:False", String.Join(" ", Azienda.Sql(Ditta.Db, "select NumeroDistinta, Emetti from FornitoriEmettiPagamenti where NumeroDistinta in (9502, 9503) order by NumeroDistinta").Rows.Cast(Of DataRow).Select(Function(r) r(0) & ":" & r(1))))
     End Sub
 
+    ''' <summary>The document type typed in the batch's foreign payments grid (DataGridCVS) is saved:
+    ''' 381, not the 380 it had (its check left the handler before the save).</summary>
+    <Fact>
+    Public Sub IlTipoDocumentoDellaValutariaSiSalva()
+        Azienda.Sql(Ditta.Db, "insert into FornitoriEmettiPagamenti (NumeroDistinta, IdFornitore, IDBanca, IdValuta, ImportoPagamento, Emetti, Pagato, Presentata, TipoDocS) values (9504, 9500, 100, 1001, 50, 1, 0, 0, '380')")
+        Clic(Distinta(9504), "Command2")
+        Dim g = CType(Controllo(Azienda.Maschera("PagamentiEmissione2"), "DataGridCVS"), DataGridView)
+        Dim cella = g.Rows(0).Cells("TipoDocS")
+        g.CurrentCell = cella
+        cella.Value = "381"
+        Azienda.ModaliChiuse(Sub() Azienda.Evento(g, "OnCellEndEdit", New DataGridViewCellEventArgs(cella.ColumnIndex, 0)))
+        Assert.Equal("381", CStr(Azienda.Sql(Ditta.Db, "select TipoDocS from FornitoriEmettiPagamenti where NumeroDistinta = 9504").Rows(0)(0)))
+    End Sub
+
     ''' <summary>Opens the list of batches (Scadenziario Command14) and picks batch numero with a
     ''' double-click, as a user does; gives back the list.</summary>
     Private Function Distinta(numero As Integer) As Form
