@@ -21,7 +21,7 @@ Friend Class PagamentiDistintaModifica
 
         On Error Resume Next
 
-        ' Column order matters: the grid setup below addresses columns by index 0 to 9, so adding
+        ' Column order matters: the grid setup below addresses columns by index 0 to 10, so adding
         ' or moving a selected field shifts every width, format and header.
         sql = "Select "
         sql = sql & vbNewLine & " NumeroDistinta,"
@@ -33,7 +33,8 @@ Friend Class PagamentiDistintaModifica
         sql = sql & vbNewLine & " Estero,"
         sql = sql & vbNewLine & " PagInEuro,"
         sql = sql & vbNewLine & " CASE WHEN Manuale = 2 THEN 'Invio Fdi' ELSE '' END,"
-        sql = sql & vbNewLine & " IDBanca"
+        sql = sql & vbNewLine & " IDBanca,"
+        sql = sql & vbNewLine & " ISNULL(Max(NumeroTransazione), 0) as NumeroTransazione"
         sql = sql & vbNewLine & " from "
         sql = sql & vbNewLine & " FornitoriEmettiPagamenti inner join Conti C on C.idconto = FornitoriEmettiPagamenti.idBanca"
         sql = sql & vbNewLine & " LEFT JOIN Valute V ON V.Id = FornitoriEmettiPagamenti.IdValuta"
@@ -116,8 +117,10 @@ Friend Class PagamentiDistintaModifica
         DataGrid1.Columns.Item(7).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
         DataGrid1.Columns.Item(8).Width = 110
         DataGrid1.Columns.Item(8).HeaderText = "Inv.Fdi"
-        ' IDBanca is fetched only for grouping and stays hidden.
+        ' IDBanca is fetched only for grouping and NumeroTransazione for the double-click; both
+        ' stay hidden.
         DataGrid1.Columns.Item(9).Visible = False
+        DataGrid1.Columns.Item(10).Visible = False
 
         DataGrid1.Columns.Item(4).DefaultCellStyle.Format = "#,##0.00"
         On Error Resume Next

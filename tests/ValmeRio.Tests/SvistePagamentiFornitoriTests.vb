@@ -53,6 +53,17 @@ Public Class SvistePagamentiFornitoriTests
         Assert.Equal("000099 X", String.Join(" ", c.ItemArray))
     End Sub
 
+    ''' <summary>A batch not yet presented, picked in PagamentiDistintaModifica, has no transaction:
+    ''' the transaction number is 0, not the one left by an earlier job (its column was missing from
+    ''' the list, so the read failed and the old number stayed).</summary>
+    <Fact>
+    Public Sub LaDistintaSceltaNonTieneLaTransazionePrecedente()
+        Azienda.Sql(Ditta.Db, "insert into FornitoriEmettiPagamenti (NumeroDistinta, IdFornitore, IDBanca, IdValuta, ImportoPagamento, Emetti, Pagato, Presentata) values (9501, 9500, 100, 1001, 50, 1, 0, 0)")
+        Azienda.Campo("VariabiliComuni", "N_transizione") = 9500.0
+        Distinta(9501)
+        Assert.Equal(0.0, CDbl(Azienda.Campo("VariabiliComuni", "N_transizione")))
+    End Sub
+
     ''' <summary>The Z key in the payments' grid of a batch flags for issue the payments of that
     ''' batch only: those of another batch stay unflagged.</summary>
     <Fact>
