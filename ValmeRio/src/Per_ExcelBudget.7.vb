@@ -199,117 +199,119 @@ Partial Module Per_ExcelBudget
                     If Not IsNt(rrcd0!quindici) Then MyXl.Application.Cells(7, N + 1).Value = rrcd0!quindici
 
                 Case 16
+                    MyXl.Application.Cells(6, N + 1).Value = " XRate"
+                Case 17
                     MyXl.Application.Cells(6, N + 1).Value = " Budget 1"
                     If Not IsNt(rrcd0!Uno) Then MyXl.Application.Cells(7, N + 1).Value = rrcd0!Uno
-                Case 17
+                Case 18
                     MyXl.Application.Cells(6, N + 1).Value = " Expenses 1"
                     If Not IsNt(rrcd0!Uno) Then MyXl.Application.Cells(7, N + 1).Value = rrcd0!Uno
-                Case 18
+                Case 19
                     MyXl.Application.Cells(6, N + 1).Value = " euroexpenses 1"
                     If Not IsNt(rrcd0!Uno) Then MyXl.Application.Cells(7, N + 1).Value = rrcd0!Uno
-                Case 19
+                Case 20
                     MyXl.Application.Cells(6, N + 1).Value = " Budget 2"
                     If Not IsNt(rrcd0!Due) Then MyXl.Application.Cells(7, N + 1).Value = rrcd0!Due
-                Case 20
+                Case 21
                     MyXl.Application.Cells(6, N + 1).Value = " Expenses 2"
                     If Not IsNt(rrcd0!Due) Then MyXl.Application.Cells(7, N + 1).Value = rrcd0!Due
-                Case 21
+                Case 22
                     MyXl.Application.Cells(6, N + 1).Value = " euroexpenses 2"
                     If Not IsNt(rrcd0!Due) Then MyXl.Application.Cells(7, N + 1).Value = rrcd0!Due
 
-                Case 22
+                Case 23
                     MyXl.Application.Cells(6, N + 1).Value = " Budget 3"
                     If Not IsNt(rrcd0!Tre) Then MyXl.Application.Cells(7, N + 1).Value = rrcd0!Tre
-                Case 23
+                Case 24
                     MyXl.Application.Cells(6, N + 1).Value = " Expenses 3"
                     If Not IsNt(rrcd0!Tre) Then MyXl.Application.Cells(7, N + 1).Value = rrcd0!Tre
-                Case 24
+                Case 25
                     MyXl.Application.Cells(6, N + 1).Value = " euroexpenses 3"
                     If Not IsNt(rrcd0!Tre) Then MyXl.Application.Cells(7, N + 1).Value = rrcd0!Tre
-                Case 25
+                Case 26
                     MyXl.Application.Cells(6, N + 1).Value = " Budget 4"
                     If Not IsNt(rrcd0!Quattro) Then MyXl.Application.Cells(7, N + 1).Value = rrcd0!Quattro
 
-                Case 26
+                Case 27
                     MyXl.Application.Cells(6, N + 1).Value = " Expenses 4"
                     If Not IsNt(rrcd0!Quattro) Then MyXl.Application.Cells(7, N + 1).Value = rrcd0!Quattro
 
-                Case 27
+                Case 28
                     MyXl.Application.Cells(6, N + 1).Value = " euroexpenses 4"
                     If Not IsNt(rrcd0!Quattro) Then MyXl.Application.Cells(7, N + 1).Value = rrcd0!Quattro
 
-                Case 28
+                Case 29
                     MyXl.Application.Cells(6, N + 1).Value = " Budget 5"
                     If Not IsNt(rrcd0!Cinque) Then MyXl.Application.Cells(7, N + 1).Value = rrcd0!Cinque
-                Case 29
+                Case 30
                     MyXl.Application.Cells(6, N + 1).Value = " Expenses 5"
                     If Not IsNt(rrcd0!Cinque) Then MyXl.Application.Cells(7, N + 1).Value = rrcd0!Cinque
-                Case 30
+                Case 31
                     MyXl.Application.Cells(6, N + 1).Value = " euroexpenses 5"
                     If Not IsNt(rrcd0!Cinque) Then MyXl.Application.Cells(7, N + 1).Value = rrcd0!Cinque
-                Case 31
+                Case 32
                     MyXl.Application.Cells(6, N + 1).Value = " Budget 6"
                     If Not IsNt(rrcd0!Sei) Then MyXl.Application.Cells(7, N + 1).Value = rrcd0!Sei
-                Case 32
+                Case 33
                     MyXl.Application.Cells(6, N + 1).Value = " Expenses 6"
                     If Not IsNt(rrcd0!Sei) Then MyXl.Application.Cells(7, N + 1).Value = rrcd0!Sei
-                Case 33
+                Case 34
                     MyXl.Application.Cells(6, N + 1).Value = " euroexpenses 6 "
                     If Not IsNt(rrcd0!Sei) Then MyXl.Application.Cells(7, N + 1).Value = rrcd0!Sei
 
-                Case 34
+                Case 35
                     MyXl.Application.Cells(6, N + 1).Value = " Budget 7"
                     If Not IsNt(rrcd0!Sette) Then MyXl.Application.Cells(7, N + 1).Value = rrcd0!Sette
-                Case 35
+                Case 36
                     MyXl.Application.Cells(6, N + 1).Value = " Expenses 7"
                     If Not IsNt(rrcd0!Sette) Then MyXl.Application.Cells(7, N + 1).Value = rrcd0!Sette
-                Case 36
+                Case 37
                     MyXl.Application.Cells(6, N + 1).Value = " euroexpenses 7"
                     If Not IsNt(rrcd0!Sette) Then MyXl.Application.Cells(7, N + 1).Value = rrcd0!Sette
 
-                Case 37
+                Case 38
                     MyXl.Application.Cells(6, N + 1).Value = " Budget 8"
                     If Not IsNt(rrcd0!Otto) Then MyXl.Application.Cells(7, N + 1).Value = rrcd0!Otto
-                Case 38
+                Case 39
                     MyXl.Application.Cells(6, N + 1).Value = " Expenses 8"
                     If Not IsNt(rrcd0!Otto) Then MyXl.Application.Cells(7, N + 1).Value = rrcd0!Otto
-                Case 39
+                Case 40
                     MyXl.Application.Cells(6, N + 1).Value = " euroexpenses 8"
                     If Not IsNt(rrcd0!Otto) Then MyXl.Application.Cells(7, N + 1).Value = rrcd0!Otto
 
-                Case 40
+                Case 41
                     MyXl.Application.Cells(6, N + 1).Value = " Budget 9"
                     If Not IsNt(rrcd0!Nove) Then MyXl.Application.Cells(7, N + 1).Value = rrcd0!Nove
-                Case 41
+                Case 42
                     MyXl.Application.Cells(6, N + 1).Value = " Expenses 9"
                     If Not IsNt(rrcd0!Nove) Then MyXl.Application.Cells(7, N + 1).Value = rrcd0!Nove
-                Case 42
+                Case 43
                     MyXl.Application.Cells(6, N + 1).Value = " euroexpenses 9"
                     If Not IsNt(rrcd0!Nove) Then MyXl.Application.Cells(7, N + 1).Value = rrcd0!Nove
 
-                Case 43
+                Case 44
                     MyXl.Application.Cells(6, N + 1).Value = " Budget 10"
                     If Not IsNt(rrcd0!Dieci) Then MyXl.Application.Cells(7, N + 1).Value = rrcd0!Dieci
-                Case 44
+                Case 45
                     MyXl.Application.Cells(6, N + 1).Value = " Expenses 10"
                     If Not IsNt(rrcd0!Dieci) Then MyXl.Application.Cells(7, N + 1).Value = rrcd0!Dieci
-                Case 45
+                Case 46
                     MyXl.Application.Cells(6, N + 1).Value = " euroexpenses 10"
                     If Not IsNt(rrcd0!Dieci) Then MyXl.Application.Cells(7, N + 1).Value = rrcd0!Dieci
 
-                Case 46
-                    MyXl.Application.Cells(6, N + 1).Value = " Budget 11"
                 Case 47
-                    MyXl.Application.Cells(6, N + 1).Value = " Expenses 11"
+                    MyXl.Application.Cells(6, N + 1).Value = " Budget 11"
                 Case 48
-                    MyXl.Application.Cells(6, N + 1).Value = " euroexpenses 11"
+                    MyXl.Application.Cells(6, N + 1).Value = " Expenses 11"
                 Case 49
-                    MyXl.Application.Cells(6, N + 1).Value = " Budget 12"
+                    MyXl.Application.Cells(6, N + 1).Value = " euroexpenses 11"
                 Case 50
-                    MyXl.Application.Cells(6, N + 1).Value = " Expenses 12"
+                    MyXl.Application.Cells(6, N + 1).Value = " Budget 12"
                 Case 51
-                    MyXl.Application.Cells(6, N + 1).Value = " euroexpenses 12 "
+                    MyXl.Application.Cells(6, N + 1).Value = " Expenses 12"
                 Case 52
+                    MyXl.Application.Cells(6, N + 1).Value = " euroexpenses 12 "
+                Case 53
                     MyXl.Application.Cells(6, N + 1).Value = " Contributo ONG "
 
             End Select
