@@ -69,7 +69,10 @@ Partial Module Per_ExcelBudget_Selezione4
         MyXl.Application.Cells(z, Col).Value = stringa
         MyXl.Application.Cells(z, Col).Font.Bold = True
         Col += 1
+        MyXl.Application.Cells(z, Col).Value = stringa
+        MyXl.Application.Cells(z, Col).Font.Bold = True
 
+        Col += 1
         Col += 1
         MyXl.Application.Cells(z, Col).Value = stringa
         MyXl.Application.Cells(z, Col).Font.Bold = True

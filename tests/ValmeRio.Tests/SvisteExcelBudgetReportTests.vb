@@ -2,8 +2,8 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips in the budget report exports of Per_ExcelBudget, on the company of Contabilita with
-''' project 10000001 numbered 9601.
+''' Slips in the budget report exports of Per_ExcelBudget and Per_ExcelBudget_Selezione4, on the
+''' company of Contabilita with project 10000001 numbered 9601.
 ''' </summary>
 Public Class SvisteExcelBudgetReportTests
     Inherits Contabilita
@@ -49,5 +49,33 @@ Public Class SvisteExcelBudgetReportTests
             Dim foglio = libro.Worksheet("Foglio1")
             Assert.Equal("XRate|Budget 1|Contributo ONG", String.Join("|", {17, 18, 54}.Select(Function(c) foglio.Cell(6, c).GetString().Trim())))
         End Using
+    End Sub
+
+    ''' <summary>Crea_Excel_ReportUe with one currency and one level-A group of one account: the
+    ''' group's total row fills the same columns as the grand total, Balance (9) and Budget Current
+    ''' Period (11) among them, and leaves Amount per Unit (13) empty (from column 9 on its totals sat
+    ''' one column left, under the ratios and the empty columns).</summary>
+    <Fact>
+    Public Sub IlTotaleDelGruppoAStaNelleColonneDelTotaleGenerale()
+        Azienda.Sql(Ditta.Db, "CREATE TABLE UeReport9601 (category nvarchar(50) NULL, ContoReport nvarchar(50) NULL, nomeconto nvarchar(50) NULL, BudgetApproved float NULL, Revision float NULL, budgetrevised float NULL, BudgetP float NULL, SpesoPrima float NULL, Budget float NULL, Conteggio float NULL, Spesa float NULL, SpesaEuro float NULL, NonEleggibile float NULL)")
+        Azienda.Sql(Ditta.Db, "insert into UeReport9601 values ('A', 'A.1', @p0, 100, 0, 100, 40, 10, 60, 2, 30, 30, 0)", "Pozzo")
+        Dim prima = Azienda.Campo("VariabiliComuni", "Id_Progetto")
+        ' As from the project's budget report form, open on the project.
+        Azienda.Sql(Ditta.Db, "update progetti set IdDateStart = @p0, IdDateEnd = @p1, IdDateProroga = @p1 where ID = 10000001", New Date(2024, 1, 1), New Date(2024, 12, 31))
+        Azienda.Campo("VariabiliComuni", "Id_Progetto") = 10000001.0
+        Apri("Gestione_BudgetReportAndSALExtra")
+        Azienda.Chiama("GestisciExcel", "CreateExcel", "")
+        Dim xl As Object = Azienda.Campo("GestisciExcel", "MyXl")
+        Try
+            Azienda.Campo("ModuliUniversali", "TblInput") = "select * from UeReport9601"
+            Azienda.ModaliChiuse(Sub() Azienda.Chiama("Per_ExcelBudget_Selezione4", "Crea_Excel_ReportUe", CStr(xl.Application.Worksheets(1).Name), 0, 2, Enumerable.Repeat(New Date(2024, 1, 1), 20).ToArray(), 1, New Double() {1001}))
+            Dim totali = Enumerable.Range(1, 40).Where(Function(r) CStr(xl.Application.Cells.Item(r, 3).Value) Like "Grand Total*").ToList()
+            Dim piene = Function(r As Integer) String.Join(" ", Enumerable.Range(1, 26).Where(Function(c) CStr(xl.Application.Cells.Item(r, c).Formula) <> ""))
+            Assert.Equal(piene(totali.Last()), piene(totali.First()))
+        Finally
+            Azienda.Campo("VariabiliComuni", "Id_Progetto") = prima
+            xl.Application.DisplayAlerts = False
+            xl.Quit()
+        End Try
     End Sub
 End Class
