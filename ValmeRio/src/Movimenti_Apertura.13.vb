@@ -207,6 +207,8 @@ Err1:
 		MsgBox(Err.Description)
 		' sql still holds the statement that failed, so that text is what is passed here.
 		SalvaInTxtComando(sql)
+		' A failed clean-up delete ends here; resuming at Errori would run it again and again.
+		If InStr(1, sql, "Delete from") = 1 Then Exit Sub
 		' Resume clears the error and continues at Errori, so the backup clean-up still runs when
 		' the insert fails.
 		Resume Errori
