@@ -306,7 +306,11 @@ Errore_Reindex:
         ' A row qualifies when either its transaction date or its report date falls in the range;
         ' BETWEEN includes both end dates.
         If Not IsNt(DataInizio.Text) And Not IsNt(DataFine.Text) Then
-            sql = sql & vbCrLf & " and "
+            If InStr(1, sql, "where") = 0 Then
+                sql = sql & vbCrLf & " where "
+            Else
+                sql = sql & vbCrLf & " and "
+            End If
             sql = sql & vbCrLf & " ("
             sql = sql & vbCrLf & " ("
             sql = sql & vbCrLf & " p.datatransazione between "

@@ -3,7 +3,8 @@ Imports Xunit
 
 ''' <summary>
 ''' Slips in the account movement lists (Movimenti_conto_1, Movimenti_contoExtra,
-''' Movimenti_Mae), on the company of Contabilita with its bank account 100.
+''' Movimenti_Mae, Movimenti_DifferenzaCambi), on the company of Contabilita with its bank account
+''' 100.
 ''' </summary>
 Public Class SvisteMovimentiContoTests
     Inherits Contabilita
@@ -66,5 +67,25 @@ Public Class SvisteMovimentiContoTests
         g.CurrentCell = linea.Cells("NumeroTransazione")
         Azienda.ModaliChiuse(Sub() Azienda.Evento(g, "OnDoubleClick", EventArgs.Empty))
         Assert.True(Azienda.Visibile("M_MovimentiMae"))
+    End Sub
+
+    ''' <summary>The exchange differences' list with only the two dates filled keeps the lines
+    ''' of the period (the date condition began with "and" after no where, the query failed and
+    ''' the list kept every line).</summary>
+    <Fact>
+    Public Sub LeDifferenzeCambiSoloConLeDateFiltranoIlPeriodo()
+        Riga("partitadoppia", 9401, New Date(2024, 5, 10), 30)
+        Riga("partitadoppia", 9402, New Date(2024, 8, 10), 40)
+        Dim prima = Azienda.Campo("VariabiliComuni", "NomeContabilità")
+        Azienda.Campo("VariabiliComuni", "NomeContabilità") = "Partitadoppia"
+        Try
+            Dim f = Apri("Movimenti_DifferenzaCambi")
+            Controllo(f, "DataInizio").Text = "01/05/2024"
+            Controllo(f, "DataFine").Text = "31/05/2024"
+            Clic(f, "Command6")
+            Assert.Equal({9401}, Righe(f).Select(Function(r) CInt(r.Cells("NumeroTransazione").Value)).Where(Function(n) n = 9401 Or n = 9402))
+        Finally
+            Azienda.Campo("VariabiliComuni", "NomeContabilità") = prima
+        End Try
     End Sub
 End Class
