@@ -47,9 +47,8 @@ Partial Friend Class Movimenti_conto_1_14
     End Sub
 
     ''' <summary>
-    ''' This handler refills the same captions as the Shown handler, with two differences. The
-    ''' contact is looked up with id 0 rather than Id_Contatto_Nuovo, and the period and currency
-    ''' are left unchanged.
+    ''' This handler refills the same captions as the Shown handler, but leaves the period and
+    ''' currency unchanged.
     ''' </summary>
     Private Sub SSTab1_Click(sender As System.Object, e As System.EventArgs) Handles SSTab1.Click
 
@@ -59,7 +58,7 @@ Partial Friend Class Movimenti_conto_1_14
         On Error Resume Next
 
         ComboBox1.Text = CaricaValore("progetti", "Titolobreve", "ID", Id_FiltraP)
-        DataCombo5.Text = CaricaValore("Contatti", "nomesocietà", "idcontatto", 0)
+        DataCombo5.Text = CaricaValore("Contatti", "nomesocietà", "idcontatto", Id_Contatto_Nuovo)
         DataCombo7.Text = CaricaValore("elencosedi", "città", "idsede", Id_FiltraI) : DataCombo3.Text = CaricaValore("elencosedi", "città", "idsede", Id_FiltraC) : DataCombo6.Text = CaricaValore("elencosedi", "città", "idsede", Id_FiltraA)
 
         ComboBox1.Text = CaricaValore("Progetti", "Titolobreve", "id", Id_FiltraP)

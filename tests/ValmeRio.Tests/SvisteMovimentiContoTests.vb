@@ -69,6 +69,23 @@ Public Class SvisteMovimentiContoTests
         Assert.True(Azienda.Visibile("M_MovimentiMae"))
     End Sub
 
+    ''' <summary>The account's movements opened on a supplier: a click on the tabs keeps the
+    ''' supplier's name as the new contact (it was looked up for id 0 and blanked).</summary>
+    <Fact>
+    Public Sub IlClicSulleSchedeTieneIlContatto()
+        Azienda.Sql(Ditta.Db, "insert into tipoanagrafica (IdTipoAnagrafica, TipoAnagrafe, IDConto, idconto1) values (9411, @p0, 100, 31)", "Fornitori")
+        Azienda.Sql(Ditta.Db, "insert into contatti (IdContatto, NomeSocietà, IdTipoAnagrafica) values (9410, @p0, 9411)", "Cartoleria Verdi")
+        Azienda.Campo("VariabiliComuni", "Id_Fornitore") = 9410.0
+        Try
+            Azienda.ModaliChiuse(Sub() Azienda.Chiama("TreatForms", "LoadForm", "movimenti_conto_1", True))
+            Dim f = Azienda.Maschera("Movimenti_conto_1_14")
+            Azienda.ModaliChiuse(Sub() Azienda.Evento(Controllo(f, "SSTab1"), "OnClick", EventArgs.Empty))
+            Assert.Equal("Cartoleria Verdi", Controllo(f, "DataCombo5").Text)
+        Finally
+            Azienda.Campo("VariabiliComuni", "Id_Fornitore") = 0.0
+        End Try
+    End Sub
+
     ''' <summary>The exchange differences' list with only the two dates filled keeps the lines
     ''' of the period (the date condition began with "and" after no where, the query failed and
     ''' the list kept every line).</summary>
