@@ -336,7 +336,8 @@ Partial Module NuovaApplCambi
         ' Runs after all four sources, so containment is checked across them. A row is removed
         ' when another row for the same project and currency pair covers its whole span. For
         ' example, with 1–31 Jan and 1 Jan–31 Mar, the January row is removed. The count includes
-        ' the row itself, so two rows with identical spans both go.
+        ' the row itself; of rows with identical spans it counts only those added before, so the
+        ' first of them stays.
         sql = "DELETE "
         sql = sql & vbCrLf & " FROM CambiaDiretto" & NomePc & "  "
         sql = sql & vbCrLf & " WHERE  (Select Count(Tasso) From CambiaDiretto" & NomePc & " CC "
@@ -345,6 +346,7 @@ Partial Module NuovaApplCambi
         sql = sql & vbCrLf & " And IdProgetto = CambiaDiretto" & NomePc & ".IdProgetto "
         sql = sql & vbCrLf & " And IdValuta = CambiaDiretto" & NomePc & ".IdValuta "
         sql = sql & vbCrLf & " And IdValutaR =CambiaDiretto" & NomePc & ".IdValutaR "
+        sql = sql & vbCrLf & " And (Inizio < CambiaDiretto" & NomePc & ".Inizio Or Fine > CambiaDiretto" & NomePc & ".Fine Or ID <= CambiaDiretto" & NomePc & ".ID)"
         sql = sql & vbCrLf & " )> 1 "
         cn.Execute(sql)
 

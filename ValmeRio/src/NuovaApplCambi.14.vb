@@ -694,7 +694,8 @@ Partial Module NuovaApplCambi
         sql &= vbCrLf & " Where IdProgetto = CambiaDirettoReport" & NomePc & ".IdProgetto "
         sql &= vbCrLf & " AND IdValuta = CambiaDirettoReport" & NomePc & ".idValuta "
         sql &= vbCrLf & " AND Inizio <= CambiaDirettoReport" & NomePc & ".Inizio "
-        sql &= vbCrLf & " AND Fine >= CambiaDirettoReport" & NomePc & ".Fine)> 1 "
+        sql &= vbCrLf & " AND Fine >= CambiaDirettoReport" & NomePc & ".Fine "
+        sql &= vbCrLf & " AND (Inizio < CambiaDirettoReport" & NomePc & ".Inizio Or Fine > CambiaDirettoReport" & NomePc & ".Fine Or ID <= CambiaDirettoReport" & NomePc & ".ID))> 1 "
         cn.Execute(sql)
         ' Leaving here keeps normal completion out of the error handler below.
         Exit Sub

@@ -78,4 +78,35 @@ Public Class SvisteApplicazioneCambiTests
         Applica(Sub() Azienda.Chiama("NuovaApplCambi", "Applica_NewTassiEuro", 10000003.0, 0.0, 1, "01/01/2024", "31/12/2024", False, False, False))
         Assert.Empty(Applica(Sub() Azienda.Chiama("NuovaApplCambi", "Applica_NewTassiReport", 10000003.0, "01/01/2024", "31/12/2024", 1, "Euro", 1001.0)))
     End Sub
+
+    ''' <summary>Two rates of a project for the same month (its own rates, 100 and 125 for KES in
+    ''' January 2024), as CambiApplicaEsercizioAperto loads them: one of them stays in the rate
+    ''' table (the containment check counted each row itself, so both went and January had no
+    ''' rate).</summary>
+    <Fact>
+    Public Sub DueCambiDelloStessoMeseNeLascianoUno()
+        Azienda.Sql(Ditta.Db, "insert into progetti (ID, TitoloBreve, IdSede, Chiuso, IdValutaReport, IdWhat, IdDateStart) values (92000001, @p0, 1, 0, 1001, 3, @p1)", "Doppio", New Date(2024, 1, 1))
+        For Each tasso In {100, 125}
+            Azienda.Sql(Ditta.Db, "insert into cambi (IdValuta, Inizio, Fine, Tasso, IdProgetto) values (1002, @p0, @p1, @p2, 92000001)", New Date(2024, 1, 1), New Date(2024, 1, 31), tasso)
+        Next
+        Applica(Sub() Azienda.Chiama("NuovaApplCambi", "CaricaTassiEuroATutti", New Date(2024, 1, 1), New Date(2024, 12, 31), 0.0))
+        Assert.Equal(1, Azienda.Sql(Ditta.Db, "select Tasso from CambiaDiretto" & CStr(Azienda.Campo("ApriDbSede", "NomePc")) & " where IdProgetto = 92000001").Rows.Count)
+    End Sub
+
+    ''' <summary>Two fixed rates of a project reported in USD for the same month (KES at 100 and
+    ''' 125 in January 2024), with a KES entry of that month: one of them stays in the report rate
+    ''' table (both went, as in the euro rates).</summary>
+    <Fact>
+    Public Sub DueCambiFissiDelloStessoMeseNeLascianoUnoNelReport()
+        Azienda.Sql(Ditta.Db, "insert into progetti (ID, TitoloBreve, IdSede, Chiuso, IdValutaReport, IdWhat, IdDateStart) values (92000002, @p0, 1, 0, 1004, 7, @p1)", "Fissi", New Date(2024, 1, 1))
+        For Each tasso In {100, 125}
+            Azienda.Sql(Ditta.Db, "insert into CambiFissi (IdValuta, Inizio, Fine, Tasso, IdProgetto, IdValutaReport, Dividi) values (1002, @p0, @p1, @p2, 92000002, 1004, 1)", New Date(2024, 1, 1), New Date(2024, 1, 31), tasso)
+        Next
+        Movimento(9201, New Date(2024, 1, 15), 1, 92000002, 1000)
+        Applica(Sub()
+                    Azienda.Chiama("NuovaApplCambi", "CaricaTassiEuroATutti", New Date(2024, 1, 1), New Date(2024, 12, 31), 0.0)
+                    Azienda.Chiama("NuovaApplCambi", "CaricaTassiReportATutti", "01/01/2024", "31/12/2024", 0.0)
+                End Sub)
+        Assert.Equal(1, Azienda.Sql(Ditta.Db, "select Tasso from CambiaDirettoReport" & CStr(Azienda.Campo("ApriDbSede", "NomePc")) & " where IdProgetto = 92000002").Rows.Count)
+    End Sub
 End Class
