@@ -280,8 +280,8 @@ Partial Friend Class ImportaParziale
         Me.Refresh()
 
         sql = "DELETE FROM CambiFissi "
-        ' Rows are selected here by FieldPrev = 1 in TempCambiFissi, not by Sel.
-        sql = sql & vbCrLf & " WHERE EXISTS (SELECT Id  from TempCambiFissi" & NomePc & " where  id = CambiFissi.IDProgetto and FieldPrev = 1)"
+        ' Rows are selected by Sel in TempCambiFissi, which starts as the office's FieldPrev.
+        sql = sql & vbCrLf & " WHERE EXISTS (SELECT IdProgetto  from TempCambiFissi" & NomePc & " where  IdProgetto = CambiFissi.IDProgetto and Sel = 1)"
         cn.Execute(sql)
         Comunica.Text = "Cambi Fissi"
 

@@ -58,6 +58,25 @@ Public Class SvisteImportaParzialeEBustaPagaTests
         Assert.Equal({150}, r.Rows.Cast(Of DataRow).Select(Function(x) CInt(x(0))))
     End Sub
 
+    ''' <summary>Import from an office (ImportaParziale), fixed rates' page: ButtonRates drops the
+    ''' fixed rates held for the project the office ticks (FieldPrev) and brings the office's for the
+    ''' same month in their place.</summary>
+    <Fact>
+    Public Sub ICambiFissiDelProgettoSonoQuelliDellaSede()
+        Const Fisso = "insert into CambiFissi (IdValuta, Inizio, Fine, Tasso, IdProgetto, IdValutaReport) values (1002, @p0, @p1, @p2, 10000002, 1001)"
+        Dim sy = Synchro()
+        Azienda.Sql(sy, "update progetti set IdWhat = 7, FieldPrev = 1 where ID = 10000002")
+        Azienda.Sql(sy, Fisso, New Date(2024, 4, 1), New Date(2024, 4, 30), 150)
+        Azienda.Sql(Ditta.Db, Fisso, New Date(2024, 4, 1), New Date(2024, 4, 30), 140)
+        Dim f = Apri("ImportaParziale")
+        Dim pagina = Controllo(f, "TabPage2")
+        CType(pagina.Parent, TabControl).SelectedTab = CType(pagina, TabPage)
+        Azienda.ModaliChiuse(Sub() Azienda.Evento(pagina, "OnEnter", EventArgs.Empty))
+        Clic(f, "ButtonRates")
+        Dim r = Azienda.Sql(Ditta.Db, "select Tasso from CambiFissi where IdProgetto = 10000002")
+        Assert.Equal({150}, r.Rows.Cast(Of DataRow).Select(Function(x) CInt(x(0))))
+    End Sub
+
     ''' <summary>Payroll rules (StrutturaBustaPaga, Personnel menu): a branch's rule with its title, a
     ''' charge account from its list and a debt account, saved with Command9, is stored.</summary>
     <Fact>
