@@ -11,7 +11,7 @@ Partial Module I_PD_FondiContab
         Dim x As Double
         Dim Param_sede As Double
         Close_rrcd()
-        Param_sede = Param_sede
+        Param_sede = Id_SedeGlobale
         Call AggiornaProgressivoPrimaNota(x)
 
         I_PD_Fondi.TRNumReg.Text = x
