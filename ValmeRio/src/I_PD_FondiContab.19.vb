@@ -6,7 +6,7 @@ Partial Module I_PD_FondiContab
     ''' </summary>
     Sub TONG_LggPrToOngStorni()
 
-        If PD_ProgR = PD_ProgR Then Exit Sub
+        If PD_ProgR = PD_ProgRDiv Then Exit Sub
         On Error GoTo errore1
 
 
