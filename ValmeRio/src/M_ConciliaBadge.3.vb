@@ -110,7 +110,7 @@ Partial Friend Class M_ConciliaBadge
                 rrcd1.AddNew()
                 rrcd1.Fields("idtransazione").Value = .Fields("idtransazione").Value
                 rrcd1.Fields("idsede").Value = .Fields("idsede").Value
-                rrcd1.Fields("Description").Value = .Fields("Description").Value
+                rrcd1.Fields("Descrizione").Value = .Fields("Description").Value
                 rrcd1.Fields("numerotransazione").Value = .Fields("numerotransazione").Value
                 rrcd1.Fields("Numerotransazioneorigine").Value = .Fields("Numerotransazioneorigine").Value
                 rrcd1.Fields("idsedeorigine").Value = .Fields("idsedeorigine").Value

@@ -2,8 +2,8 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips in the badge reconciliation (M_ConciliaBadgeCosti) and the Extra ledger's
-''' posting (M_Partitadoppia_Extra).
+''' Slips in the badge reconciliation (M_ConciliaBadgeCosti, the summary of M_ConciliaBadge)
+''' and the Extra ledger's posting (M_Partitadoppia_Extra).
 ''' </summary>
 Public Class SvisteConciliaBadgeELibroExtraTests
     Inherits Contabilita
@@ -57,6 +57,21 @@ Public Class SvisteConciliaBadgeELibroExtraTests
         costi.Close()
         Dim spuntate = Azienda.Sql(Ditta.Db, "select NumeroTransazione from partitadoppia where IDConto = 5202 and Seleziona <> 0")
         Assert.Equal({5220}, spuntate.Rows.Cast(Of DataRow).Select(Function(r) CInt(r(0))))
+    End Sub
+
+    ''' <summary>The summary of a split transaction (M_ConciliaBadge, Command13): each row of the
+    ''' summary keeps the description of its line (the column was left empty).</summary>
+    <Fact>
+    Public Sub IlRiepilogoDellaRipartizioneTieneLaDescrizione()
+        Azienda.Sql(Ditta.Db, "insert into conti (IdConto, NomeConto, ContoReport, IdChiave, IdProgetto, IdGruppoCoge, idgruppi, IdMastro) values (9301, @p0, 'B.5.4', 'B.5.4', 10000001, 52, 'B.5', 4)", "Cancelleria")
+        Azienda.Sql(Ditta.Db, "insert into partitadoppia (NumeroTransazione, IdSede, DataTransazione, DataReport, IDConto, IdGruppo, IdValuta, idprogettorendiconto, IdSedeCompetenza, EuroDepositi, EuroPrelievi, ImportoDepositi, ImportoPrelievi, Description) values (9302, 1, @p0, @p0, 9301, 52, 1001, 10000001, 1, 25, 0, 25, 0, @p1)", New Date(2024, 6, 3), "Carta e toner")
+        Azienda.Sql(Ditta.Db, "insert into PartitaDoppiaRipartizioni (NumeroTransazione, IdSede, NumeroTransazioneOrigine, IdSedeOrigine) values (9302, 1, 9300, 1)")
+        Azienda.Campo("Controlla_correzione_Buste", "N_transizioneRipartita") = 9300.0
+        Azienda.Campo("Controlla_correzione_Buste", "Sede_PassaggioRipartita") = 1.0
+        Dim badge = Azienda.Maschera("M_ConciliaBadge")
+        Azienda.ModaliChiuse(Sub() Azienda.Evento(Controllo(badge, "Command13"), "OnClick", EventArgs.Empty))
+        Dim righe = Azienda.Sql("CoGeDatiTemp", "select Descrizione from RiepilogoRipartizioni where NumeroTransazione = 9302")
+        Assert.Equal({"Carta e toner"}, righe.Rows.Cast(Of DataRow).Select(Function(r) Convert.ToString(r(0))))
     End Sub
 
     ''' <summary>Extra ledger's posting (M_Partitadoppia_Extra): a line in euro only, its foreign
