@@ -195,7 +195,7 @@ Partial Module MastriXLS
             Else
                 Ssql = Ssql & " AND ("
             End If
-            Ssql = Ssql & "  GruppiCoge.IdMacro = 3"
+            Ssql = Ssql & "  GruppiCoge.IdMacro = 2"
         End If
         ' Closes the bracket only when at least one IdMacro test was opened, so no flags means no
         ' account-type filter.

@@ -92,4 +92,30 @@ Public Class SvisteCorrezioneRipartizioneEMastriTests
         Dim r = Azienda.Sql(Ditta.Db, "select saldo from ExpRiepVar" & CStr(Azienda.Campo("ApriDbSede", "NomePc")) & " where Gruppi = @p0", "Servizi")
         Assert.Equal("75", String.Join(" ", r.Rows.Cast(Of DataRow).Select(Function(x) If(IsDBNull(x(0)), "NULL", CDec(x(0)).ToString("0")))))
     End Sub
+
+    ''' <summary>The groups that a ledger query of March 2031 (a function of MastriXLS) lists with the
+    ''' payables flag alone (Pay), on a payable of 30 and a bank's 20 of that month.</summary>
+    Private Function GruppiDeiDebiti(funzione As String) As String()
+        If Azienda.Sql(Ditta.Db, "select * from conti where IdConto = 9320").Rows.Count = 0 Then
+            Azienda.Sql(Ditta.Db, "insert into gruppicoge (IDGruppo, IdGruppi, Gruppi, category, IDMacro) values (93, 'D.93', @p0, 'P', 2)", "Debiti")
+            Azienda.Sql(Ditta.Db, "insert into conti (IdConto, NomeConto, ContoReport, IdChiave, IdProgetto, IdGruppoCoge, idgruppi, IdMastro, IDTipoConto) values (9320, @p0, 'D.93.1', 'D.93.1', 10000001, 93, 'D.93', 2, 1)", "Fornitori")
+            For Each r In {New Object() {9321, 9320, 93, 30}, New Object() {9322, 100, 31, 20}}
+                Azienda.Sql(Ditta.Db, "insert into partitadoppia (NumeroTransazione, IdSede, DataTransazione, DataReport, IdConto, IdGruppo, IdProgetto, IdProgettoRendiconto, IdValuta, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi, IdSedeCompetenza, IdSedeAmm) values (@p0, 1, @p1, @p1, @p2, @p3, 10000001, 10000001, 1001, @p4, 0, @p4, 0, 1, 1)", r(0), New Date(2031, 3, 10), r(1), r(2), r(3))
+            Next
+        End If
+        For Each nome In {"Id_Progetto", "Id_sede", "Id_SedeAmm", "Id_Valuta"}
+            Azienda.Campo("VariabiliComuni", nome) = 0.0
+        Next
+        Azienda.Campo("VariabiliComuni", "ContoInizio") = ""
+        Azienda.Campo("VariabiliComuni", "NomeContabilità") = "Partitadoppia"
+        Dim sql = CStr(Azienda.Chiama("MastriXLS", funzione, New Date(2031, 1, 1), New Date(2031, 3, 1), New Date(2031, 3, 31), False, False, False, False, True))
+        Return Azienda.Sql(Ditta.Db, sql).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Gruppi"))).Distinct().ToArray()
+    End Function
+
+    ''' <summary>The balances by ledger (F_StrSaldiMastriXls) asked for payables alone list the
+    ''' payable, not the bank (the filter chose the receivables' macro category).</summary>
+    <Fact>
+    Public Sub ISaldiDeiSoliDebitiElencanoIDebiti()
+        Assert.Equal({"Debiti"}, GruppiDeiDebiti("F_StrSaldiMastriXls"))
+    End Sub
 End Class
