@@ -175,7 +175,7 @@ Partial Module MastriXLS
             Else
                 Ssql = Ssql & " AND ("
             End If
-            Ssql = Ssql & "  GruppiCoge.IdMacro = 3"
+            Ssql = Ssql & "  GruppiCoge.IdMacro = 2"
         End If
         ' Closes the group only if a flag opened it. With no flag set, nothing is added.
         Dim pos3 As Integer

@@ -118,4 +118,11 @@ Public Class SvisteCorrezioneRipartizioneEMastriTests
     Public Sub ISaldiDeiSoliDebitiElencanoIDebiti()
         Assert.Equal({"Debiti"}, GruppiDeiDebiti("F_StrSaldiMastriXls"))
     End Sub
+
+    ''' <summary>The ledgers' lines (F_StrMastriXls) asked for payables alone list the payable, not
+    ''' the bank (the filter chose the receivables' macro category).</summary>
+    <Fact>
+    Public Sub IMastriDeiSoliDebitiElencanoIDebiti()
+        Assert.Equal({"Debiti"}, GruppiDeiDebiti("F_StrMastriXls"))
+    End Sub
 End Class
