@@ -43,6 +43,29 @@ Public Class SvisteModUpdateDbEBilanciTests
         Assert.Equal({"31", "10150540"}, r.Rows(0).ItemArray.Select(Function(v) Convert.ToString(v)))
     End Sub
 
+    ''' <summary>ModUpdateDb's renumbering of the 118 accounts (Sostituisci118, then
+    ''' Sostituisci118Irak and Sostituisci118IrakBis) on a purchase whose code of the old range has
+    ''' no account saved under it: the purchase keeps its code (it was overwritten with NULL), while
+    ''' one on a renumbered account takes the new number.</summary>
+    <Fact>
+    Public Sub UnCodiceSenzaContoSalvatoResta()
+        Azienda.Sql(Ditta.Db, "insert into conti (IdConto, NomeConto, IdProgetto, idSedeLocale) values (1189300003, @p0, 10000001, 1)", "Cassa")
+        For Each conto In {1189300001, 1189300003}
+            Azienda.Sql(Ditta.Db, "insert into Acquisti (IdAcquisto, IDConto) values (9331, @p0)", conto)
+        Next
+        Dim sede = Azienda.Campo("Identificasede", "Id_SedeGlobale")
+        Azienda.Campo("Identificasede", "Id_SedeGlobale") = 2.0
+        Try
+            For Each lavoro In {"Sostituisci118", "Sostituisci118Irak", "Sostituisci118IrakBis"}
+                Azienda.ModaliChiuse(Sub() Azienda.Chiama("ModUpdateDb", lavoro))
+            Next
+        Finally
+            Azienda.Campo("Identificasede", "Id_SedeGlobale") = sede
+        End Try
+        Dim r = Azienda.Sql(Ditta.Db, "select IDConto from Acquisti where IdAcquisto = 9331 order by IdAutonumber")
+        Assert.Equal({"1189300001", "19436196"}, r.Rows.Cast(Of DataRow).Select(Function(x) Convert.ToString(x(0))))
+    End Sub
+
     ''' <summary>ModuleBilanci.TotaleQuadro closing the assets section of two lines, 100 and 50,
     ''' writes their sum, 150, as the section total (the formula named the Italian SOMMA, which
     ''' the sheet does not know).</summary>
