@@ -371,7 +371,7 @@ L1:
         Exit Function
 L0:
         MsgBox(Err.Description)
-        Resume Next
+        Exit Function
 
     End Function
 
