@@ -132,6 +132,7 @@ Partial Friend Class M_ConciliaBadge
             End While
             .Close()
         End With
+        rrcd1.Close()
         On Error Resume Next
         Cursor = System.Windows.Forms.Cursors.AppStarting
         AccessReport(Percorso_db, "RiepilogoRipartizioni", 2)

@@ -74,6 +74,18 @@ Public Class SvisteConciliaBadgeELibroExtraTests
         Assert.Equal({"Carta e toner"}, righe.Rows.Cast(Of DataRow).Select(Function(r) Convert.ToString(r(0))))
     End Sub
 
+    ''' <summary>The same summary hands back the shared recordset rrcd1 closed, so the form's next
+    ''' save of a line (Salvataggio), which opens it, does not fail (it stayed open on the summary
+    ''' table).</summary>
+    <Fact>
+    Public Sub IlRiepilogoDellaRipartizioneChiudeIlRecordset()
+        Azienda.Campo("Controlla_correzione_Buste", "N_transizioneRipartita") = 9310.0
+        Azienda.Campo("Controlla_correzione_Buste", "Sede_PassaggioRipartita") = 1.0
+        Dim badge = Azienda.Maschera("M_ConciliaBadge")
+        Azienda.ModaliChiuse(Sub() Azienda.Evento(Controllo(badge, "Command13"), "OnClick", EventArgs.Empty))
+        Assert.Equal(0, CInt(CallByName(Azienda.Campo("ModuliUniversali", "rrcd1"), "State", CallType.Get)))
+    End Sub
+
     ''' <summary>Extra ledger's posting (M_Partitadoppia_Extra): a line in euro only, its foreign
     ''' amounts left empty, is saved with the exchange rate 1, not 0.</summary>
     <Fact>
