@@ -408,7 +408,7 @@ L0:
 
         Exit Function
 L0:
-        Resume Next
+        Exit Function
     End Function
     Public Sub E_UpdateDataFattura()
         On Error GoTo Err_
