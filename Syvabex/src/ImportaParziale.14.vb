@@ -245,7 +245,7 @@ Partial Class ImportaParziale
         sql = "DELETE FROM CambiFissi "
         ' Rows whose ErrField is 1 keep their fixed rates. Under SQL null logic, rows whose
         ' ErrField is NULL are kept too, because NOT (NULL = 1) is not true.
-        sql = sql & vbCrLf & " WHERE EXISTS (SELECT Id  from TempCambiFissi" & NomePc & " where  id = CambiFissi.IDProgetto and Sel = 1 and not ErrField=1)"
+        sql = sql & vbCrLf & " WHERE EXISTS (SELECT IdProgetto  from TempCambiFissi" & NomePc & " where  IdProgetto = CambiFissi.IDProgetto and Sel = 1 and not ErrField=1)"
         cn.Execute(sql)
         Comunica.Text = "Cambi Fissi"
 

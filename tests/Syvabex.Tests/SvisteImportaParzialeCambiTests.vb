@@ -2,7 +2,7 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' A slip in 005's own copy of the import from an office (ImportaParziale).
+''' Slips in 005's own copy of the import from an office (ImportaParziale).
 ''' </summary>
 Public Class SvisteImportaParzialeCambiTests
     Implements IClassFixture(Of Azienda), IDisposable
@@ -42,5 +42,28 @@ Public Class SvisteImportaParzialeCambiTests
         Azienda.ModaliChiuse(Sub() Azienda.Evento(pagina, "OnEnter", EventArgs.Empty))
         Dim r = Azienda.Sql(Ditta.Db, "select ErrField, ErrHq from [TempCambi" & pc & "] where IdProgetto = 10000002")
         Assert.Equal({True, True}, r.Rows.Cast(Of DataRow).Single().ItemArray.Select(Function(v) CBool(v)))
+    End Sub
+
+    ''' <summary>Fixed rates' page (TabPage2): ButtonRates drops the fixed rates held for the project
+    ''' the office ticks (FieldPrev) and brings the office's for the same month in their place.</summary>
+    <Fact>
+    Public Sub ICambiFissiDelProgettoSonoQuelliDellaSede()
+        Azienda.Sql(Ditta.Db, "insert into valute (Id, Descrizione) values (9201, @p0), (1001, @p1)", "UGX", "EUR")
+        Azienda.Sql(Ditta.Db, "insert into progetti (ID, TitoloBreve, IdSede, IdWhat, FieldPrev, UseDReport, UseDDoc) values (92000001, @p0, 2, 7, 1, 0, 0)", "Pozzi Uganda")
+        Azienda.Sql(Ditta.Db, "insert into CambiFissi (IdValuta, Inizio, Fine, Tasso, IdProgetto, IdValutaReport) values (9201, @p0, @p1, 140, 92000001, 1001)", New Date(2024, 4, 1), New Date(2024, 4, 30))
+        Dim sy = "CogeDatiSynchro" & CStr(Azienda.Campo("ApriDbSede", "NomePc"))
+        Azienda.Sql("master", "BACKUP DATABASE [" & Ditta.Db & "] TO DISK = N'C:\coge\Backup\" & Ditta.Db & ".bak'")
+        Azienda.Sql("master", "RESTORE DATABASE [" & sy & "] FROM DISK = N'C:\coge\Backup\" & Ditta.Db & ".bak' WITH REPLACE")
+        Azienda.Sql(sy, "update CambiFissi set Tasso = 150 where IdProgetto = 92000001")
+        Azienda.Campo("Variabili", "StringaSynchro") = Azienda.Campo("ApriDbSede", "ConnServer") & "Database=" & sy & ";"
+        Azienda.Campo("VariabiliComuni", "Id_sede") = 2.0
+        Dim f = Azienda.Maschera("ImportaParziale")
+        Azienda.ModaliChiuse(Sub() Azienda.Chiama("TreatForms", "LoadForm", "ImportaParziale", True))
+        Dim pagina = Azienda.Controllo(Of TabPage)(f, "TabPage2")
+        CType(pagina.Parent, TabControl).SelectedTab = pagina
+        Azienda.ModaliChiuse(Sub() Azienda.Evento(pagina, "OnEnter", EventArgs.Empty))
+        Azienda.ModaliChiuse(Sub() Azienda.Controllo(Of Button)(f, "ButtonRates").PerformClick(), DialogResult.Yes)
+        Dim r = Azienda.Sql(Ditta.Db, "select Tasso from CambiFissi where IdProgetto = 92000001")
+        Assert.Equal({150}, r.Rows.Cast(Of DataRow).Select(Function(x) CInt(x(0))))
     End Sub
 End Class
