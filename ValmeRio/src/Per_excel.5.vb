@@ -42,7 +42,7 @@ Partial Module Per_excel
             .Shadow = False
             .Underline = XlUnderlineStyle.xlUnderlineStyleNone
         End With
-        TblInput = "Select TitoloBreve from progetti where (chiuso =0 or chiuso is null) and id = 10000001 or idsede = " & C_Sede & " order by titolobreve"
+        TblInput = "Select TitoloBreve from progetti where (chiuso =0 or chiuso is null) and (id = 10000001 or idsede = " & C_Sede & ") order by titolobreve"
         ExportRsetInXls("A2", TblInput)
         Close_rrcd()
         sql = "SELECT "

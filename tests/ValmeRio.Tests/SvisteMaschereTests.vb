@@ -122,4 +122,22 @@ Public Class SvisteMaschereTests
             Assert.Equal({"Data Inizio 01/01/2024", " Data fine 30/06/2025"}, {libro.Worksheet("Attivita").Cell("C1").GetString(), libro.Worksheet("Attivita").Cell("D1").GetString()})
         End Using
     End Sub
+
+    ''' <summary>Utilities > Command2, export of a branch's tables (PreparaFilesExecSede, CmdExp):
+    ''' the Filtri sheet lists the open projects of the branch, not a closed one.</summary>
+    <Fact>
+    Public Sub LEsportazioneDellaSedeTralasciaIProgettiChiusi()
+        Azienda.Sql(Ditta.Db, "insert into progetti (ID, TitoloBreve, IdSede, Chiuso) values (10000009, @p0, 1, 1)", "Chiuso")
+        Try
+            Clic(Apri("Avvio_utilities"), "Command2")
+            Dim f = Azienda.Maschera("PreparaFilesExecSede")
+            Controllo(f, "TxtTesto").Text = "Sede"
+            Dim cartella = Salvando(Sub() Clic(f, "CmdExp"))
+            Using libro As New ClosedXML.Excel.XLWorkbook(IO.Path.Combine(cartella, "Sede.xlsx"))
+                Assert.Equal({"ONG"}, libro.Worksheet("Filtri").Column(1).CellsUsed().Select(Function(c) c.GetString()))
+            End Using
+        Finally
+            Azienda.Sql(Ditta.Db, "delete from progetti where ID = 10000009")
+        End Try
+    End Sub
 End Class
