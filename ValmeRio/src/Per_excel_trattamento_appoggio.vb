@@ -356,7 +356,7 @@ Partial Module Per_excel
 2:
         Close_rrcd()
         MyXl.Application.Visible = False
-        Mid(memoryNatura1, 1, 1) = "C"
+        memoryNatura1 = "C" & Mid(memoryNatura1, 2)
         NameFileex = memoryNatura1 & "Bilancio.xlsx"
         SalvaXls(NameFileex)
         Exit Sub

@@ -84,4 +84,20 @@ Public Class SvisteExcelBilanciTests
         Dim totale = Enumerable.Range(5, 10).First(Function(r) CStr(xl.Application.Cells.Item(r, 1).Value) = "Grand Total")
         Assert.Equal("100", CStr(xl.Application.Cells.Item(totale, 11).Value))
     End Sub
+
+    ''' <summary>Project's balance (Crea_Excel_Bilancio_Progetto) of a year with no movement: the
+    ''' workbook reaches the Save dialog as CBilancio.xlsx, as the other balances name it, and is
+    ''' saved.</summary>
+    <Fact>
+    Public Sub IlBilancioDelProgettoSiSalva()
+        Dim prima = Azienda.Campo("VariabiliComuni", "Id_Progetto")
+        Dim cartella As String
+        Try
+            Azienda.Campo("VariabiliComuni", "Id_Progetto") = 10000001.0
+            cartella = Salvando(Sub() Azienda.ModaliChiuse(Sub() Azienda.Chiama("Per_excel", "Crea_Excel_Bilancio_Progetto", New Date(2030, 1, 1), New Date(2030, 12, 31))))
+        Finally
+            Azienda.Campo("VariabiliComuni", "Id_Progetto") = prima
+        End Try
+        Assert.True(IO.File.Exists(IO.Path.Combine(cartella, "CBilancio.xlsx")))
+    End Sub
 End Class
