@@ -61,9 +61,7 @@ Partial Module Per_excel_BilancioBi
         sql = sql & vbCrLf & " TmpBilancioRiassunto.idprogettorendiconto > 10000001 "
         sql = sql & vbCrLf & " group BY "
         sql = sql & vbCrLf & " progetti.Id, "
-        ' Grouping also by nomeconto gives one row per project and account name, so the same
-        ' project can come back more than once in the outer loop.
-        sql = sql & vbCrLf & " TmpBilancioRiassunto.nomeconto, "
+        ' One row per project, with all its charges summed under 'Oneri progetto'.
         sql = sql & vbCrLf & " progetti.titolobreve "
         sql = sql & vbCrLf & " ORDER BY "
         sql = sql & vbCrLf & " progetti.titolobreve, "
