@@ -537,6 +537,9 @@ FiltroAnno: sql = sql & vbCrLf & " P.anno=" & Val(Anno.Text)
 
 	Private Sub ImportoNetto_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ImportoNetto.Enter
 
+		' A date, allowance or salary that does not convert is skipped, as Visualizza does: an
+		' empty or invalid allowance or salary gives 0,00.
+		On Error Resume Next
 		' The net amount counts 26 allowance days plus one salary. For an allowance of 40 and a
 		' salary of 1000 it is 26 × 40 + 1000 = 2040, shown as "2,040.00".
 		DayOfyear = 26
@@ -547,13 +550,11 @@ FiltroAnno: sql = sql & vbCrLf & " P.anno=" & Val(Anno.Text)
 		MonthOfYear = Math.Abs(DateDiff(Microsoft.VisualBasic.DateInterval.Month, CDate(DataStart.Text), CDate(DataFine.Text))) + 1
 		mesi = MonthOfYear
 
-		' DataStart, DataFine, Diaria and salario must hold a valid date or number. These
-		' conversions, and the ones on the line above, run before any error handler is set in this
-		' method, so empty or invalid text raises an exception.
+		' Without valid dates the line above is skipped and mesi keeps the last count; the amount
+		' below does not use it.
 		Dim NewValuta As Decimal = CDec(DayOfyear * (CDbl(Diaria.Text) + 0) + (CDbl(salario.Text) + 0))
 		' FormatNumber rounds to two decimals and groups digits using the current culture.
 		ImportoNetto.Text = FormatNumber(NewValuta, 2)
-		On Error Resume Next
 		With ImportoNetto
 			' Selecting the whole text lets typing replace the computed value.
 			.Select(0, Len(.Text))
