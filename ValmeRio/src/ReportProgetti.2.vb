@@ -269,8 +269,9 @@ Partial Friend Class ReportProgetti
 		DCInterim.Focus()
 		Stringa = CStr(DataInizio)
 		' Reset before the budget check so a project without a budget does not show the previous
-		' revision. StringaNome, however, keeps its old value in that case.
+		' revision nor print from the previous project's budget table.
 		Revisions.Text = CStr(0)
+		StringaNome = ""
 		Dim IdProgettoCorrente As Double = Id_Progetto
 		If VerificaBudget(IdProgettoCorrente) Then
 			N_revisione = Seleziona_revisione(IdProgettoCorrente)
@@ -297,6 +298,7 @@ Partial Friend Class ReportProgetti
 					Id_Valuta = F_ValutaReport(Id_Progetto)
 				End If
 				Revisions.Text = CStr(0)
+				StringaNome = ""
 				If VerificaBudget(Id_Progetto) Then
 					N_revisione = Seleziona_revisione(Id_Progetto)
 					Revisions.Text = CStr(N_revisione)
