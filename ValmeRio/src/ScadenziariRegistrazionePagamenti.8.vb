@@ -189,7 +189,7 @@ Partial Friend Class ScadenziariRegistrazionePagamenti
     Private Sub EsportaInExcel()
         Dim ProgressivoBis As String
 
-        If DataGrid1 IsNot Nothing Then
+        If DataGrid1 IsNot Nothing AndAlso DataGrid1.Rows.Count > 0 Then
 
             GetExcel(NomeFolderTemp & "\ExpForm.xlsx")
 

@@ -50,4 +50,16 @@ Public Class SvisteRegistrazionePagamentiTests
         Dim pagamento = Azienda.Sql(Ditta.Db, "select EuroDepositi from partitadoppia where IdContatto = 6001 and EuroDepositi > 0")
         Assert.Equal({300D}, pagamento.Rows.Cast(Of DataRow).Select(Function(r) CDec(r(0))))
     End Sub
+
+    ''' <summary>Export to Excel (Command8) with no instalment listed opens no workbook and shows
+    ''' no error (the empty grid gave no clipboard content, setting it raised, and Excel stayed open
+    ''' on an empty sheet).</summary>
+    <Fact>
+    Public Sub LEsportazioneSenzaRateNonApreExcel()
+        Dim f = Apri("ScadenziariRegistrazionePagamenti")
+        Assert.Equal(0, CType(Controllo(f, "DataGrid1"), DataGridView).Rows.Count)
+        Azienda.Campo("GestisciExcel", "MyXl") = Nothing
+        Assert.Empty(Clic(f, "Command8"))
+        Assert.Null(Azienda.Campo("GestisciExcel", "MyXl"))
+    End Sub
 End Class
