@@ -167,7 +167,7 @@ Partial Module StampaRicevuta
                 Else
                     sql = sql & NomeContabilità & ".datatransazione " & "between  "
                 End If
-                sql = sql & StringaData(DataAvvio)
+                sql = sql & StringaData(DataInizio)
                 sql = sql & vbCrLf & " and "
                 sql = sql & StringaData(DataFine)
 
