@@ -30,15 +30,17 @@ Public Class SvisteReportProgettiStampaBudgetTests
     End Sub
 
     ''' <summary>With ReportProgetti open on the project of budget BudgetSP, picking the Nairobi
-    ''' project, which has no budget, and its local expenses (Command1) print no report (it was
-    ''' built from BudgetSP, the budget of the project picked before).</summary>
+    ''' project, which has no budget, its local expenses in total by budget line (Command8) print no
+    ''' report (it was built on BudgetSP, the budget of the project picked before).</summary>
     <Fact>
     Public Sub UnProgettoSenzaBudgetNonStampaColBudgetDelPrecedente()
         Azienda.Sql(Ditta.Db, "update progetti set Description = @p0, IdDateStart = @p1, IdDateEnd = @p2, IdDateProroga = @p2 where ID = 10000001", "BudgetSP", New Date(2024, 1, 1), New Date(2024, 12, 31))
         Azienda.Chiama("funzioniSynchroTabelleStandard", "CreaTabellaBudget", "BudgetSP")
         Azienda.Sql(Ditta.Db, "update progetti set IdDateStart = @p0, IdDateEnd = @p1, IdDateProroga = @p1 where ID = 10000002", New Date(2024, 1, 1), New Date(2024, 12, 31))
         Azienda.Sql(Ditta.Db, "insert into datereport (id, KindOfReport, periodo, IdData) values (10000002, 'Report', 1, @p0)", New Date(2024, 6, 30))
-        IO.File.Delete("C:/coge/Reports/MovimentiLoco.txt")
+        ' Command8 reads the state of the project's office.
+        Azienda.Sql(Ditta.Db, "update elencosedi set IdStato = 1")
+        IO.File.Delete("C:/coge/Reports/TotaleMovimentiLoco.txt")
         Clic(Apri("Avvio_1"), "Command3")
         Dim budget = Azienda.Maschera("Avvio_budget")
         Scegli(budget, "DcProg1", 10000001)
@@ -47,7 +49,7 @@ Public Class SvisteReportProgettiStampaBudgetTests
         Dim f = Azienda.Maschera("ReportProgetti")
         Assert.Equal({CStr(Azienda.Chiama("ModuleTraduzioni", "S_NoBudget"))}, Azienda.ModaliChiuse(Sub() Scegli(f, "DcProgettoL", 10000002)))
         Scegli(f, "DCInterim", 1S)
-        Clic(f, "Command1")
-        Assert.False(IO.File.Exists("C:/coge/Reports/MovimentiLoco.txt"))
+        Clic(f, "Command8")
+        Assert.False(IO.File.Exists("C:/coge/Reports/TotaleMovimentiLoco.txt"))
     End Sub
 End Class
