@@ -44,7 +44,7 @@ Partial Module QueryMae
         VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & " or"
         VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & " b.idconto = " & Funzioni_leggi_conto_fornitori.Id_contoChiusuraE
         VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & " or"
-        VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & " b.idconto = " & Funzioni_leggi_conto_fornitori.Id_contoChiusuraE
+        VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & " b.idconto = " & Funzioni_leggi_conto_fornitori.Id_contoChiusuraP
 
         VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & " ))) "
         RR = CType(CreateObject("ADODB.Recordset"), ADODB.Recordset)
@@ -107,7 +107,7 @@ ErrHandler:
         VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & " or"
         VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & " b.idconto = " & Funzioni_leggi_conto_fornitori.Id_contoChiusuraE
         VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & " or"
-        VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & " b.idconto = " & Funzioni_leggi_conto_fornitori.Id_contoChiusuraE
+        VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & " b.idconto = " & Funzioni_leggi_conto_fornitori.Id_contoChiusuraP
         VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & " ))  "
         VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & " )"
 
