@@ -136,8 +136,8 @@ lbl0:
             P1 = 10000 / rs1.RecordCount
             rs1.MoveFirst()
         End If
-        Dim DataRend As Date
-        Dim DataTr As Date
+        Dim DataRend As Object
+        Dim DataTr As Object
         Dim D1 As Double
         D1 = F_ValutaReport(C_Progetto)
         On Error GoTo lblerr

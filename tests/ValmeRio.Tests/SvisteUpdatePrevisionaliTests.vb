@@ -42,4 +42,20 @@ Public Class SvisteUpdatePrevisionaliTests
         Assert.Equal(300D, CDec(Riga(10000001, 2036, 100, 1)("Budget")))
         Assert.Equal(500D, CDec(Riga(10000001, 2036, 110, 2)("Budget")))
     End Sub
+
+    ''' <summary>CaricaSpesoRendiconto: a shilling row of the branch project with no report date, read
+    ''' after a row of 15 March (rate 125), is converted at the rate for no date, 1, as the first
+    ''' row would be: 1000 stays 1000 while the dated 1000 gives 8 (the null date was not
+    ''' assigned, so the row took the March rate of the row before it and gave 8).</summary>
+    <Fact>
+    Public Sub UnaRigaSenzaDataReportNonPrendeLaDataDellaPrecedente()
+        Azienda.Sql(Ditta.Db, "insert into CambiInfoEuro (IsoValuta, Inizio, Fine, Tasso) values ('KES', @p0, @p1, 125)", New Date(2024, 3, 1), New Date(2024, 3, 31))
+        For Each movimento In {New Object() {96401, New Date(2024, 3, 15)}, New Object() {96402, DBNull.Value}}
+            Azienda.Sql(Ditta.Db, "insert into partitadoppia (NumeroTransazione, IdSede, DataTransazione, DataReport, IdConto, IdGruppo, IdProgetto, IdProgettoRendiconto, IdValuta, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi, DareRendiconto, AvereRendiconto, IdSedeAmm) values (@p0, 2, @p2, @p1, 110, 31, 10000002, 10000002, 1002, 1000, 0, 8, 0, 0, 0, 2)", movimento(0), movimento(1), New Date(2024, 3, 15))
+        Next
+        Azienda.Campo("ApriDbSede", "Id_TassoUsd") = False
+        Azienda.ModaliChiuse(Sub() Azienda.Chiama("UpdatePrevisionali", "CaricaSpesoRendiconto", 10000002.0, 2024, 2.0))
+        Dim dare = Azienda.Sql(Ditta.Db, "select DareRendiconto from partitadoppia where NumeroTransazione in (96401, 96402) order by NumeroTransazione")
+        Assert.Equal({8D, 1000D}, dare.Rows.Cast(Of DataRow).Select(Function(r) CDec(r(0))).ToArray())
+    End Sub
 End Class
