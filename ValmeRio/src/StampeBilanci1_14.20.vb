@@ -2,7 +2,7 @@ Partial Module StampeBilanci1_14
     ''' <summary>
     ''' Rebuilds AnalisiAnni with one SpesoN column per month starting from January of Anno. For
     ''' example, Anno two years before the current year gives NumeroMesi = 24, so the table gets 25
-    ''' columns (Speso1..Speso25).
+    ''' columns (Speso1..Speso25). With no year given (0), Anno is the current year.
     ''' </summary>
     Public Sub EstrazioniOneriProgettiDaAnno(Optional ByRef Anno As Integer = 0)
         On Error Resume Next
@@ -16,6 +16,7 @@ Partial Module StampeBilanci1_14
         Dim DataIn As Date
         Dim DataOut As Date
         Dim NumeroMesi As Integer = 1
+        If Anno = 0 Then Anno = Year(Today)
         NumeroMesi = Year(Today) - Anno
         NumeroMesi = NumeroMesi * 12
         sql = "CREATE TABLE [AnalisiAnni] ("

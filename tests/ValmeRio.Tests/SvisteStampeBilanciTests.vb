@@ -35,4 +35,17 @@ Public Class SvisteStampeBilanciTests
         Azienda.ModaliChiuse(Sub() Azienda.Chiama("StampeBilanci1_14", "CreaStampaSerieRegistrazionePdDataTransazione", 0.0, 0.0, False, 0.0, 0.0, 0.0, "", ""))
         Assert.Equal(1, CInt(Azienda.Sql(Ditta.Db, "select count(*) from StampaRegistrazione where NumeroTransazione = 96201").Rows(0)(0)))
     End Sub
+
+    ''' <summary>The yearly analysis of project charges (EstrazioniOneriProgettiDaAnno) called with no
+    ''' year starts from this year: AnalisiAnni holds the branch project's 30 of January, with no
+    ''' message (year 0 made some 24,000 month columns, so the CREATE failed and each month's
+    ''' updates showed a message).</summary>
+    <Fact>
+    Public Sub LAnalisiSenzaAnnoParteDaQuestAnno()
+        Azienda.Sql(Ditta.Db, "insert into partitadoppia (NumeroTransazione, IdSede, DataTransazione, DataReport, IdConto, IdGruppo, IdProgetto, IdProgettoRendiconto, IdValuta, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi) values (96202, 1, @p0, @p0, 110, 31, 10000002, 10000002, 1001, 30, 0, 30, 0)", New Date(Date.Today.Year, 1, 20))
+        Dim messaggi = Azienda.ModaliChiuse(Sub() Azienda.Chiama("StampeBilanci1_14", "EstrazioniOneriProgettiDaAnno", Type.Missing))
+        Assert.Empty(messaggi)
+        Assert.Equal(30D, CDec(Azienda.Sql(Ditta.Db, "select Speso1 from AnalisiAnni where IdProgetto = 10000002").Rows(0)(0)))
+    End Sub
+
 End Class
