@@ -71,7 +71,7 @@ Partial Module StampeBilanci1_14
             sql = sql & vbCrLf & ") "
             EseguiSqlComm(sql)
 
-            ' This second pass only touches project 100000001. It overwrites the value just set
+            ' This second pass only touches project 10000001. It overwrites the value just set
             ' with the sum over accounts whose idmastro is 4, so it must run after the general
             ' update.
             sql = " UPDATE AnalisiAnni set "
@@ -97,7 +97,7 @@ Partial Module StampeBilanci1_14
                 sql = sql & vbCrLf & "  ))) "
 
             End If
-            sql = sql & vbCrLf & "  ) where idprogetto = 100000001"
+            sql = sql & vbCrLf & "  ) where idprogetto = 10000001"
             EseguiSqlComm(sql)
 
 

@@ -48,4 +48,18 @@ Public Class SvisteStampeBilanciTests
         Assert.Equal(30D, CDec(Azienda.Sql(Ditta.Db, "select Speso1 from AnalisiAnni where IdProgetto = 10000002").Rows(0)(0)))
     End Sub
 
+    ''' <summary>The same analysis for this year counts for the NGO project 10000001 only its cost
+    ''' accounts (ledger 4): a cost of 50 paid from the bank in January gives 50 (the pass for the
+    ''' NGO named project 100000001, which no project is, so the cost and the bank cancelled out
+    ''' to 0).</summary>
+    <Fact>
+    Public Sub LAnalisiDellOngContaSoloICosti()
+        Azienda.Sql(Ditta.Db, "insert into conti (IdConto, NomeConto, ContoReport, IdChiave, IdProgetto, IdGruppoCoge, idgruppi, IdMastro, IDTipoConto) values (96203, 'Conto 96203', 'B.96203', 'B.96203', 10000001, 52, 'B.96203', 4, 1)")
+        For Each riga In {New Object() {96203, 50, 0}, New Object() {100, 0, 50}}
+            Azienda.Sql(Ditta.Db, "insert into partitadoppia (NumeroTransazione, IdSede, DataTransazione, DataReport, IdConto, IdGruppo, IdProgetto, IdProgettoRendiconto, IdValuta, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi) values (96203, 1, @p0, @p0, @p1, 31, 10000001, 10000001, 1001, @p2, @p3, @p2, @p3)", New Date(Date.Today.Year, 1, 20), riga(0), riga(1), riga(2))
+        Next
+        Dim messaggi = Azienda.ModaliChiuse(Sub() Azienda.Chiama("StampeBilanci1_14", "EstrazioniOneriProgettiDaAnno", Date.Today.Year))
+        Assert.Empty(messaggi)
+        Assert.Equal(50D, CDec(Azienda.Sql(Ditta.Db, "select Speso1 from AnalisiAnni where IdProgetto = 10000001").Rows(0)(0)))
+    End Sub
 End Class
