@@ -218,13 +218,16 @@ Errore:
         End If
         cn.Execute(sql)
 
-        ' Same as the previous delete, but SpeseP, SpeseD, Precedente and Successivo are not
-        ' checked, so rows with values there are removed as well.
+        ' Same as the previous delete.
         sql = "delete from Previsionaleanno where"
         sql = sql & vbCrLf & "  idrisorsa = 1"
         sql = sql & vbCrLf & " and BUDGET =0"
         sql = sql & vbCrLf & " and mese1 =0"
         sql = sql & vbCrLf & " and Spese1 =0"
+        sql = sql & vbCrLf & " and SpeseP =0"
+        sql = sql & vbCrLf & " and SpeseD =0"
+        sql = sql & vbCrLf & " AND Precedente =0"
+        sql = sql & vbCrLf & " and Successivo =0"
 
         For i = 2 To 12
             sql = sql & vbCrLf & " and mese" & i & " =0"
