@@ -17,6 +17,8 @@ Partial Class Transferhq_IE
         Dim C_idsede As Integer
         ' Set once Errori has resumed at Errori1, so a second error ends the procedure.
         Dim B_Ripreso As Boolean
+        ' Set while an edit's delete and reinsert run in one database transaction.
+        Dim InTransazione As Boolean
 
         ' Only project ids above 10000001 move C_SedeC to the project's sede. The transfer and
         ' bank rows use 10000001 itself as idprogetto.
@@ -358,7 +360,10 @@ condizione0:
         ' correction.
         On Error GoTo Errori
         ' An edit rewrites the whole entry. Every row of this number for Sede_Passaggio is
-        ' deleted, and the rows are inserted again from the form.
+        ' deleted, and the rows are inserted again from the form, in one transaction that
+        ' Errori rolls back.
+        cn.BeginTrans()
+        InTransazione = True
         TblOutput = "delete FROM PartitaDoppia "
         TblOutput += " WHERE NumeroTransazione = "
         TblOutput &= CDbl(Numerotransazione.Text)
@@ -828,6 +833,8 @@ fine1:
 ' condizione2.
 condizione4:
         On Error GoTo Errori
+        cn.BeginTrans()
+        InTransazione = True
         TblOutput = "delete  FROM PartitaDoppia "
         TblOutput += " WHERE NumeroTransazione = "
         TblOutput &= CDbl(Numerotransazione.Text)
@@ -1072,6 +1079,8 @@ condizione4:
 condizione3:
 Errori1:
         Close_rrcd()
+        If InTransazione Then cn.CommitTrans()
+        InTransazione = False
 
         ' Rounding correction: sums euro deposits minus euro withdrawals for this entry and
         ' sede. The entry is in balance when the sum is 0.
@@ -1169,8 +1178,8 @@ Errori1:
 
         Exit Sub
 
-' After any error the user sees the message, the row being added is dropped, and the correction
-' still runs once on whatever rows were saved.
+' After any error the user sees the message, the row being added is dropped, an edit is rolled
+' back to the entry as it was, and the correction still runs once on whatever rows were saved.
 Errori:
         MsgBox(Err.Description)
         If B_Ripreso Then Exit Sub
@@ -1178,6 +1187,8 @@ Errori:
         If rrcd4.State <> 0 Then
             If rrcd4.EditMode <> 0 Then rrcd4.CancelUpdate()
         End If
+        If InTransazione Then cn.RollbackTrans()
+        InTransazione = False
         Resume Errori1
 
     End Sub

@@ -42,4 +42,21 @@ Public Class SvisteTransferhqIEDifferenzaCambiTests
         Assert.False(IsDBNull(netto))
         Assert.Equal(300D, CDec(netto))
     End Sub
+
+    ''' <summary>Transferhq_IE: a correction whose bank row cannot be saved (a gross of 0 gives a
+    ''' rate of 0, and the bank's euro amount no number) shows the error and leaves the entry as it
+    ''' was (its rows were deleted first and only the transfers row came back).</summary>
+    <Fact>
+    Public Sub UnaCorrezioneNonRegistrataLasciaLaScritturaComEra()
+        Dim id = Rientro("17/04/2024")
+        Dim numero = Ultima()
+        Azienda.Campo("VariabiliComuni", "N_transizione") = numero
+        Azienda.Campo("VariabiliComuni", "Sede_Passaggio") = 1
+        Azienda.Campo("VariabiliComuni", "Id_Transferhq") = id
+        Azienda.ModaliChiuse(Sub() Azienda.Chiama("ChiamaCorrezioneContabilità", "Correggi_Contabilità"))
+        Dim c = Azienda.Maschera("Transferhq_IE")
+        Controllo(c, "grossbirr").Text = "0"
+        Assert.NotEmpty(Clic(c, "Command1"))
+        Assert.Equal("110:300-0 200:0-300", Movimenti(numero))
+    End Sub
 End Class
