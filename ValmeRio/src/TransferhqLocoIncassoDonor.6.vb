@@ -117,6 +117,9 @@ Private Sub SalvataggioIncassoInLoco()
 		TblInput = "Select * from Transfershq where numerotransazione =" & Val(Numerotransazione.Text).ToString(System.Globalization.CultureInfo.InvariantCulture)
 		
 		rrcd1.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+		' A value that does not convert (an empty rate) shows its message and releases the
+		' recordset with its new row, so the next save can open it again.
+		On Error GoTo ErrSalvataggio
 		If rrcd1.EOF Then
 			rrcd1.AddNew()
 		End If
@@ -167,7 +170,13 @@ Private Sub SalvataggioIncassoInLoco()
 		
 		Close_rrcd()
 		
-		
+		Exit Sub
+ErrSalvataggio:
+		MsgBox(Err.Description)
+		If rrcd1.State <> 0 Then
+			If rrcd1.EditMode <> 0 Then rrcd1.CancelUpdate()
+			rrcd1.Close()
+		End If
 	End Sub
 	
 	Private Sub Carica_Conti()

@@ -46,6 +46,20 @@ Public Class SvisteTransferhqLocoIncassoDonorTests
         Assert.Equal("110:500-0 250:0-500", Movimenti(Ultima() - 1))
     End Sub
 
+    ''' <summary>A receipt saved with its rate box still empty (the net amount typed but not
+    ''' confirmed with Enter) shows the error, and the next receipt's transfer is recorded (the failed
+    ''' conversion crashed the save and left the transfers' recordset open with its new row, so
+    ''' every later save failed).</summary>
+    <Fact>
+    Public Sub DopoUnCambioVuotoIlTrasferimentoSeguenteSiRegistra()
+        Dim f = Incasso(1001, "500")
+        Controllo(f, "ExchangeRate").Text = ""
+        Assert.NotEmpty(Clic(f, "Command1"))
+        Dim trasferimenti = CInt(Azienda.Sql(Ditta.Db, "select count(*) from transfershq").Rows(0)(0))
+        Clic(Incasso(1001, "500"), "Command1")
+        Assert.Equal(trasferimenti + 1, CInt(Azienda.Sql(Ditta.Db, "select count(*) from transfershq").Rows(0)(0)))
+    End Sub
+
     ''' <summary>Leaving the project box after the date was cleared sends the user back to the date
     ''' (the empty date was converted and the form crashed).</summary>
     <Fact>
