@@ -100,7 +100,7 @@ Friend Class VisualizzaSaldiRendicontiExtra
 
     Private Sub DataGrid1_DoubleClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DataGrid1.DoubleClick
         On Error Resume Next
-        If IsNt(DataGrid1.Rows.Count) Then Exit Sub
+        If IsNt(DataGrid1.Rows.Count) Or DataGrid1.CurrentRow Is Nothing Then Exit Sub
         ' The scroll position and current row are saved before this form hides, so that
         ' Ridimensiona can reselect them later.
         PosStart1 = DataGrid1.FirstDisplayedScrollingRowIndex
