@@ -17,7 +17,8 @@ Partial Class Transferhq_IE
         Dim C_idsede As Integer
         ' Set once Errori has resumed at Errori1, so a second error ends the procedure.
         Dim B_Ripreso As Boolean
-        ' Set while an edit's delete and reinsert run in one database transaction.
+        ' Set while the entry's rows (after an edit's delete) are written in one database
+        ' transaction.
         Dim InTransazione As Boolean
 
         ' Only project ids above 10000001 move C_SedeC to the project's sede. The transfer and
@@ -92,8 +93,10 @@ condizione1:
 
         rrcd4.Open(TblOutput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         ' From here on, a failing field assignment or Update jumps to Errori, which shows the
-        ' error instead of the record number.
+        ' error instead of the record number and rolls back the rows already written.
         On Error GoTo Errori
+        cn.BeginTrans()
+        InTransazione = True
         ' A negative gross amount records a reversal.
         If grossbirr.Text < 0 Then GoTo condizione2
 
@@ -344,10 +347,12 @@ condizione1:
             rrcd4.Fields("TassoCambio").Value = 1 / F_TassoRendiconto(StringaValuta(rrcd4.Fields("IdValuta").Value), rrcd4.Fields("DataReport").Value, rrcd4.Fields("idprogettorendiconto").Value)
         End If
         rrcd4.Update()
-' Reached with or without a charge row. It shows the new number and calls P_AggiornaLoco for the
-' global sede before the correction.
+' Reached with or without a charge row. It commits the rows, shows the new number and calls
+' P_AggiornaLoco for the global sede before the correction.
 fine:
         rrcd4.Close()
+        cn.CommitTrans()
+        InTransazione = False
         Numerotransazione.Text = NrTransazione
         MsgBox(S_InfoRcdNr() & NrTransazione)
         P_AggiornaLoco(NrTransazione, Id_SedeGlobale)
@@ -1178,8 +1183,8 @@ Errori1:
 
         Exit Sub
 
-' After any error the user sees the message, the row being added is dropped, an edit is rolled
-' back to the entry as it was, and the correction still runs once on whatever rows were saved.
+' After any error the user sees the message, the row being added is dropped, the rows written are
+' rolled back (an edit keeps the entry as it was), and the correction still runs once.
 Errori:
         MsgBox(Err.Description)
         If B_Ripreso Then Exit Sub

@@ -15,7 +15,7 @@ Public Class SvisteTransferhqIEDifferenzaCambiTests
 
     ''' <summary>300 euro come back from Nairobi's project to Nairobi's bank, with no exchange
     ''' difference typed; gives the id of the transfer row.</summary>
-    Private Function Rientro(data As String) As Object
+    Private Function Rientro(data As String, Optional lordo As String = "300") As Object
         Azienda.Campo("VariabiliComuni", "Id_sede") = 0
         Dim f = Apri("Transferhq_IE")
         Controllo(f, "Iddate").Text = data
@@ -27,6 +27,7 @@ Public Class SvisteTransferhqIEDifferenzaCambiTests
         For Each campo In {"NetTransferred", "grossbirr", "received", "CambiatiInforEuro"}
             Controllo(f, campo).Text = "300"
         Next
+        Controllo(f, "grossbirr").Text = lordo
         Controllo(f, "ExchangeRate").Text = "1"
         Clic(f, "Command1")
         Azienda.ChiudiForm()
@@ -58,5 +59,13 @@ Public Class SvisteTransferhqIEDifferenzaCambiTests
         Controllo(c, "grossbirr").Text = "0"
         Assert.NotEmpty(Clic(c, "Command1"))
         Assert.Equal("110:300-0 200:0-300", Movimenti(numero))
+    End Sub
+
+    ''' <summary>Transferhq_IE: a new return whose bank row cannot be saved (a gross of 0) leaves no
+    ''' entry on its day (the transfers row was kept alone, unbalanced).</summary>
+    <Fact>
+    Public Sub UnRientroNonRegistratoNonLasciaUnaScritturaSbilanciata()
+        Rientro("18/04/2024", "0")
+        Assert.Equal(0, CInt(Azienda.Sql(Ditta.Db, "select count(*) from partitadoppia where DataTransazione = @p0", New Date(2024, 4, 18)).Rows(0)(0)))
     End Sub
 End Class
