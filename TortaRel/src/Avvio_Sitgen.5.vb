@@ -16,9 +16,9 @@ Partial Public Class Avvio_Sitgen
                     Exit Sub
                 End If
 
-                ' From here a failing step is skipped and the next one still runs, so the selector
-                ' is reset after the save either way.
-                On Error Resume Next
+                ' If the row is missing or cannot be saved, the error is shown, the recordset is
+                ' closed and the selector is left as it is.
+                On Error GoTo errori
                 ' Cursor type 2 and lock type 3 are ADODB's dynamic cursor and optimistic lock,
                 ' which Update needs to write the row.
                 rrcd1.Open("Select * from BusteTabellaContiUtili  where id = " & (Me.id_tabella), cn, 2, 3)
@@ -38,6 +38,14 @@ Partial Public Class Avvio_Sitgen
             End If
         End If
 
+        Exit Sub
+errori:
+        MsgBox(Err.Description)
+        Resume chiudi
+chiudi:
+        On Error Resume Next
+        rrcd1.CancelUpdate()
+        Close_rrcd()
     End Sub
 
     Private Sub DataGridPersonale_dblClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DataGridPersonale.DoubleClick
