@@ -15,6 +15,7 @@ Partial Public Class ImportaFE
         Dim C_NomeFile As String
         Dim Found As Integer
         Dim ricerca As Integer
+        Dim InTransazione As Boolean
 
 
         If IsNt(Id_SedeGlobale) = True Then Call IdSedeGlobal()
@@ -80,7 +81,9 @@ Partial Public Class ImportaFE
         End If
 
         ' This recordset is used only as the target for AddNew, for the supplier line and for
-        ' every tax line below.
+        ' every tax line below. The lines are written in one transaction, so a failure leaves none.
+        cn.BeginTrans()
+        InTransazione = True
         rrcd4.Open("select * from partitadoppia where idtransazione =0", cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
 
@@ -366,6 +369,8 @@ Partial Public Class ImportaFE
             rrcd0.MoveNext()
         End While
         rrcd4.Close()
+        cn.CommitTrans()
+        InTransazione = False
 
         rrcd0.Close()
 
@@ -395,11 +400,17 @@ Partial Public Class ImportaFE
 
         Exit Sub
 
-' Each error shows its message, logs the failing SQL and resumes at the next statement, so a
-' failed step does not stop the later writes.
+' Each error shows its message, logs the last SQL and stops the registration: a line still
+' being added is dropped, the journal lines already written are rolled back and the recordsets
+' are closed.
 Err_:
         MsgBox(Err.Description)
         SalvaInTxtComando(sql)
-        Resume Next
+        Resume Chiudi
+Chiudi:
+        On Error Resume Next
+        rrcd4.CancelUpdate()
+        If InTransazione Then cn.RollbackTrans()
+        Call Close_rrcd()
     End Sub
 End Class
