@@ -329,9 +329,10 @@ Errore:
         If MsgBox("Load Exchange Rates ? ", vbYesNo) = MsgBoxResult.No Then
             Exit Sub
         End If
-        ' From here on, errors do not stop the sequence. A failed delete or import is skipped, and
-        ' the "Done" message still appears.
-        On Error Resume Next
+        ' From here on, errHandler shows the message, closes the connection and ends the load, so
+        ' a synchro connection that does not open stops it before the deletes and no "Done" is
+        ' shown.
+        On Error GoTo errHandler
         ProgressBar1.Visible = True
         cn_Synchro.Open(ConnServer)
 
@@ -362,6 +363,11 @@ Errore:
         MsgBox("Done!!!!!")
         ' Reloads the screen so the totals reflect the imported rates.
         Ridimensiona()
+        Exit Sub
+errHandler:
+        MsgBox(Err.Description)
+        If cn_Synchro.State <> ADODB.ObjectStateEnum.adStateClosed Then cn_Synchro.Close()
+        ProgressBar1.Visible = False
     End Sub
 
     ''' <summary>

@@ -15,9 +15,10 @@ Partial Friend Class ImportaParziale
         If MsgBox("Load Exchange Rates ? ", vbYesNo + vbDefaultButton1) = vbNo Then Exit Sub
 
 
-        ' From here on, any failing statement is skipped and the next one runs. A failed delete or
-        ' import does not stop the later steps, and the cursor is still reset.
-        On Error Resume Next
+        ' From here on, errHandler shows the message, closes the connection, resets the cursor and
+        ' ends the load, so a synchro connection that does not open stops it before the deletes and
+        ' no "Done" is shown.
+        On Error GoTo errHandler
 
         Me.Cursor = Cursors.AppStarting
 
@@ -59,6 +60,12 @@ Partial Friend Class ImportaParziale
 
 
 
+        Exit Sub
+errHandler:
+        MsgBox(Err.Description)
+        If cn_Synchro.State <> ADODB.ObjectStateEnum.adStateClosed Then cn_Synchro.Close()
+        ProgressBar1.Visible = False
+        Me.Cursor = Cursors.Default
     End Sub
     ''' <summary>
     ''' Copies IdWhat, UseDReport, UseDDoc and FieldPrev from the synchronisation database for
