@@ -114,7 +114,9 @@ Partial Class ImportaParziale
 
         risp = MsgBox("Load Exchange Rates ? ", MsgBoxStyle.YesNo)
         If risp = MsgBoxResult.No Then Exit Sub
-        On Error Resume Next
+        ' A failing step shows its message and ends the load, so a synchro connection that does
+        ' not open stops it before the delete and no "Done" is shown.
+        On Error GoTo errHandler
         Me.Cursor = Cursors.AppStarting
         ProgressBar1.Visible = True
 
@@ -152,6 +154,12 @@ Partial Class ImportaParziale
         Me.Cursor = Cursors.Default
         MsgBox("Done !!!! ")
 
+        Exit Sub
+errHandler:
+        MsgBox(Err.Description)
+        If cn_Synchro.State <> ADODB.ObjectStateEnum.adStateClosed Then cn_Synchro.Close()
+        ProgressBar1.Visible = False
+        Me.Cursor = Cursors.Default
     End Sub
 
     ''' <summary>

@@ -165,7 +165,9 @@ errHandler:
         If IsNt(NomeDbSynchro) Then Exit Sub
         If MsgBox("Load Exchange Rates ? ", vbYesNo + vbDefaultButton1) = vbNo Then Exit Sub
 
-        On Error Resume Next
+        ' A failing step shows its message and ends the load, so a synchro connection that does
+        ' not open stops it before the delete and no "Done" is shown.
+        On Error GoTo errHandler
 
         ProgressBar1.Visible = True
 
@@ -203,6 +205,12 @@ errHandler:
         Me.Cursor = Cursors.Default
         MsgBox("Done !!!! ")
 
+        Exit Sub
+errHandler:
+        MsgBox(Err.Description)
+        If cn_Synchro.State <> ADODB.ObjectStateEnum.adStateClosed Then cn_Synchro.Close()
+        ProgressBar1.Visible = False
+        Me.Cursor = Cursors.Default
     End Sub
 
     ''' <summary>
@@ -273,7 +281,9 @@ errHandler:
 
         If MsgBox("Load Exchange Rates ? ", vbYesNo + vbDefaultButton1) = vbNo Then Exit Sub
 
-        On Error Resume Next
+        ' A failing step shows its message and ends the load, so a synchro connection that does
+        ' not open stops it before the delete and no "Done" is shown.
+        On Error GoTo errHandler
 
         ProgressBar1.Visible = True
 
@@ -307,5 +317,11 @@ errHandler:
         Me.Cursor = Cursors.Default
         MsgBox("Done !!!! ")
 
+        Exit Sub
+errHandler:
+        MsgBox(Err.Description)
+        If cn_Synchro.State <> ADODB.ObjectStateEnum.adStateClosed Then cn_Synchro.Close()
+        ProgressBar1.Visible = False
+        Me.Cursor = Cursors.Default
     End Sub
 End Class
