@@ -21,10 +21,8 @@ Partial Friend Class Avvio_Cambi
 		
 		Apri_SCTemp()
 		
-		' Any error from here on resumes at the next statement. A first run, where the drops find
-		' no table, still goes on to the creates. A row that fails inside a loop is skipped and
-		' the loop moves on.
-		On Error GoTo errori
+		' A first run, where the drops find no table, still goes on to the creates.
+		On Error Resume Next
 		' All three temporary tables are dropped and recreated empty, so each import reads only
 		' the file just chosen.
 		sql = "drop TABLE [CambiInforEuro] "
@@ -62,6 +60,8 @@ Partial Friend Class Avvio_Cambi
 		sql = sql & vbCrLf & "  [Tasso] [float] NULL "
 		sql = sql & vbCrLf & ") "
 		EseguiSqlCommTmp(sql)
+		' From here any error is shown at errori and ends the job, with its row not saved.
+		On Error GoTo errori
 		
 		If MsgBox(S_AskImport & " Tab. InforEuro!", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
 			CommonDialog1Open.FileName = "CambiInforEuro.Txt"
@@ -298,13 +298,18 @@ Partial Friend Class Avvio_Cambi
 			.Close()
 		End With
 		
-		' The label is cleared and the bar hidden only on this path. It runs even after errors,
-		' because every error resumes.
 		Label1.Text = ""
 		ProgressBar1.Visible = False
 		Exit Sub
 errori: 
-		Resume Next
+		MsgBox(Err.Description)
+		If rrcd1.State = ADODB.ObjectStateEnum.adStateOpen Then
+			If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+			rrcd1.Close()
+		End If
+		If rrcd0.State = ADODB.ObjectStateEnum.adStateOpen Then rrcd0.Close()
+		Label1.Text = ""
+		ProgressBar1.Visible = False
 	End Sub
 	
 	Private Sub Command2_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)

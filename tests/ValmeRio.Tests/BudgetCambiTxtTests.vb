@@ -74,13 +74,16 @@ Public Class BudgetCambiTxtTests
     End Sub
 
     ''' <summary>Runs a job answering its message boxes in turn, accepting the folder dialog it opens
-    ''' and each file dialog with the next of the given files typed in its name box.</summary>
-    Friend Shared Sub Dialoghi(lavoro As Action, file As String(), ParamArray risposte() As DialogResult)
+    ''' and each file dialog with the next of the given files typed in its name box; returns the
+    ''' texts of the message boxes.</summary>
+    Friend Shared Function Dialoghi(lavoro As Action, file As String(), ParamArray risposte() As DialogResult) As List(Of String)
         Dim n = 0, k = 0
+        Dim testi As New List(Of String)
         Dim t As New Timer With {.Interval = 300}
         AddHandler t.Tick, Sub()
                                For Each d As Form In Application.OpenForms.Cast(Of Form).ToList()
                                    If d.GetType().Name = "MessageBoxForm" Then
+                                       testi.Add(CStr(d.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(d)))
                                        d.DialogResult = If(n < risposte.Length, risposte(n), DialogResult.OK)
                                        n += 1
                                        d.Close()
@@ -101,7 +104,8 @@ Public Class BudgetCambiTxtTests
         Finally
             t.Dispose()
         End Try
-    End Sub
+        Return testi
+    End Function
 
     Private Shared Iterator Function Tutti(c As Control) As IEnumerable(Of Control)
         For Each x As Control In c.Controls

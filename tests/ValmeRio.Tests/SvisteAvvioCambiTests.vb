@@ -2,8 +2,8 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Slips in the currency menu (Avvio_Cambi): the import of the Banca d'Italia rates
-''' and the check of the direct rates.
+''' Slips in the currency menu (Avvio_Cambi): the import of the Banca d'Italia rates, one of them
+''' with no rate, and the check of the direct rates.
 ''' </summary>
 Public Class SvisteAvvioCambiTests
     Inherits Contabilita
@@ -26,6 +26,22 @@ Public Class SvisteAvvioCambiTests
         Next
         Dim righe = Azienda.Sql(Ditta.Db, "select IsoValuta, IdValuta from CambiUic")
         Assert.Equal({"KES 1002"}, righe.Rows.Cast(Of DataRow).Select(Function(r) r(0) & " " & r(1)))
+    End Sub
+
+    ''' <summary>"Tables Import Exchange Rates" (Command19) with a Banca d'Italia file whose second
+    ''' line has no rate: the rate that cannot be saved is told to the user, and the UN import is not
+    ''' offered as if all went well (the failed save was skipped with no word).</summary>
+    <Fact>
+    Public Sub UnCambioDellaBancaDItaliaSenzaTassoNonSiSaltaInSilenzio()
+        Dim cartella = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), Ditta.Db & "UicSenzaTasso")).FullName
+        Dim file = IO.Path.Combine(cartella, "CambiUIC.txt")
+        IO.File.WriteAllLines(file, {"idAutoNumber;IsoValuta;Inizio;Fine;Tasso", "1;""KES"";01/04/2024;30/04/2024;142,35", "2;""UGX"";01/04/2024;30/04/2024;"})
+        Dim f = Apri("Avvio_Cambi")
+        Dim testi = BudgetCambiTxtTests.Dialoghi(Sub() Azienda.Evento(Controllo(f, "Command19"), "OnClick", EventArgs.Empty), {file}, DialogResult.No, DialogResult.Yes, DialogResult.No)
+        Dim domanda = CStr(Azienda.Chiama("ModuleTraduzioni", "S_AskImport"))
+        Assert.Equal({domanda & " Tab. InforEuro!", domanda & " Tab. Banca d'Italia!"}, testi.Take(2))
+        Assert.Equal(3, testi.Count)
+        Assert.DoesNotContain(domanda, testi(2))
     End Sub
 
     ''' <summary>Direct Rates (CheckBox4) with a rate of the Nairobi project entered twice for March
