@@ -284,7 +284,10 @@ L1:
         ' reopened between them.
         NrInizio = 0
         NrFine = 0
+        ' A failed closing entry is shown at L2 and ends the closing.
+        On Error GoTo L2
         Aggiorna_Lgg()
+        On Error Resume Next
         Close_rrcd()
         Apri_SCTemp()
         NrInizio = 0

@@ -54,6 +54,10 @@ Partial Friend Class ChiusuraBilancio
         ' with idtransazione 0.
         TblOutput = "Select * from PartitaDoppia where idtransazione =0"
         rrcd4.Open(TblOutput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+        ' The closing and opening entries are written in one transaction. From here any run-time
+        ' error jumps to AggInsUtil, which rolls them all back and passes the error on.
+        cn.BeginTrans()
+        On Error GoTo AggInsUtil
 
         rrcd0.MoveFirst()
 
@@ -72,10 +76,7 @@ Partial Friend Class ChiusuraBilancio
                 NrFine = df
                 Contatore.Text = df & " di " & NumContatori
                 Contatore.Refresh()
-                ' From here any run-time error jumps to AggInsUtil, which resumes at the next
-                ' statement. A failing field assignment or Update is therefore skipped and the
-                ' loop carries on. The handler stays in force for the opening loop too. Errors
-                ' raised before the first posted row are not caught by it.
+                ' The handler stays in force for the opening loop too.
                 On Error GoTo AggInsUtil
                 'Annullamento delle precedenti  scritture
                 rrcd4.AddNew()
@@ -403,6 +404,7 @@ Partial Friend Class ChiusuraBilancio
             ProgressBar2.Value = Passo_attuale1
             rrcd0.MoveNext()
         Loop
+        cn.CommitTrans()
 
 ' Uscita is reached only by falling through after the opening loop. Resume Next lets every Close
 ' run even if a recordset is already closed or was never opened.
@@ -416,9 +418,14 @@ Uscita:
         CreaQueryBilanci()
         Exit Sub
 
-' Resume Next continues at the statement after the one that failed.
+' A failed statement drops the pending row and every entry of the run, and the error goes to the
+' caller, which stops the closing.
 AggInsUtil:
-        Resume Next
+        Dim exErr As Exception = Err.GetException()
+        If rrcd4.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd4.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
+        cn.RollbackTrans()
+        Close_rrcd()
+        Throw exErr
 
 
     End Sub

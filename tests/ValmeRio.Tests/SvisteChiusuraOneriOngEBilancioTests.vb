@@ -4,7 +4,7 @@ Imports Xunit
 ''' <summary>
 ''' Slips in the year-end closings: the charges-to-NGO entries of ChiusurPerFineEs
 ''' (RegistraCaOng), and the balance that ChiusuraBilancio stores (Button15) and its definitive
-''' closing (Button17).
+''' closing (Button17), also when one of its entries fails.
 ''' </summary>
 Public Class SvisteChiusuraOneriOngEBilancioTests
     Inherits Contabilita
@@ -73,5 +73,41 @@ Public Class SvisteChiusuraOneriOngEBilancioTests
         Azienda.ModaliChiuse(Sub() Azienda.Evento(data, "OnKeyPress", New KeyPressEventArgs(ChrW(13))))
         Clic(f, "Button15")
         Assert.Equal({"70"}, Azienda.Sql(Ditta.Db, "select ParzialeEuroConto from BilancioRiassuntoDettagliato where IdConto = 100 and IdGruppoCoge is null").Rows.Cast(Of DataRow).Select(Function(r) CDec(r(0)).ToString("0")))
+    End Sub
+
+    ''' <summary>The definitive closing (Button17) of a year with a posting on an account that has no
+    ''' ledger, so no closing account: the failed closing entry is told to the user, no half-made
+    ''' entry stays in the books and the closing date is not stored (the error was skipped, the rest
+    ''' of the entries was saved and the closing went on as done).</summary>
+    <Fact>
+    Public Sub UnaChiusuraDefinitivaFallitaNonLasciaScrittureAMetaNeLaDataDiChiusura()
+        Dim db = Ditta.Db
+        Azienda.Sql(db, "delete from TabellaContiUtili where ID between 1 and 5")
+        Azienda.Sql(db, "insert into contatorepd (Contatore, iddate, Descrizione) select 9900, @p0, @p1 where not exists (select 1 from contatorepd)", New Date(2023, 12, 31), "Contatore Prima Nota")
+        Try
+            For Each conto In {New Object() {301, "Apertura", 1, 5}, New Object() {302, "Chiusura economica", 2, 5}, New Object() {303, "Avanzo economico", 3, 1},
+                               New Object() {304, "Avanzo patrimoniale", 4, 2}, New Object() {305, "Chiusura patrimoniale", 5, 5}}
+                Azienda.Sql(db, "insert into conti (IdConto, NomeConto, ContoReport, IdChiave, IdProgetto, IdGruppoCoge, IdMastro, IDTipoConto) values (@p0, @p1, @p2, @p2, 10000001, 52, @p3, 1)", conto(0), conto(1), "Z." & CStr(conto(0)), conto(3))
+                Azienda.Sql(db, "insert into TabellaContiUtili (ID, IDConto, Description) values (@p0, @p1, @p2)", conto(2), conto(0), conto(1))
+            Next
+            Azienda.Sql(db, "insert into conti (IdConto, NomeConto, ContoReport, IdChiave, IdProgetto, IdGruppoCoge, IDTipoConto) values (420, @p0, 'Z.420', 'Z.420', 10000001, 52, 1)", "Varie")
+            For Each riga In {New Object() {420, 80, 0}, New Object() {100, 0, 80}}
+                Azienda.Sql(db, "insert into partitadoppia (NumeroTransazione, IdSede, DataTransazione, DataReport, IdConto, IdGruppo, IdProgetto, IdProgettoRendiconto, IdValuta, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi, Description, IdSedeCompetenza, IdSedeAmm) values (7403, 1, @p0, @p0, @p1, 52, 10000001, 10000001, 1001, @p2, @p3, @p2, @p3, @p4, 1, 1)", New Date(2024, 6, 10), riga(0), riga(1), riga(2), "Varie 74")
+            Next
+            Dim f = Apri("ChiusuraBilancio")
+            Controllo(f, "DataInizioPeriodo").Text = "01/01/2024"
+            Dim data = Controllo(f, "DataDefinitiva")
+            data.Text = "31/12/2024"
+            Azienda.ModaliChiuse(Sub() Azienda.Evento(data, "OnKeyPress", New KeyPressEventArgs(ChrW(13))))
+            Clic(f, "Button15")
+            Dim chiusoAl = Azienda.Sql(db, "select IdDataBilancio from progetti where id = 10000001").Rows(0)(0)
+            Dim messaggi = Clic(f, "Button17")
+            Assert.Equal(0, CInt(Azienda.Sql(db, "select count(*) from partitadoppia where Description = 'Chiusura periodo contabile'").Rows(0)(0)))
+            Assert.Equal(chiusoAl, Azienda.Sql(db, "select IdDataBilancio from progetti where id = 10000001").Rows(0)(0))
+            Assert.Equal(2, messaggi.Count)
+            Assert.True(f.Enabled)
+        Finally
+            Azienda.Sql(db, "delete from TabellaContiUtili where ID between 1 and 5")
+        End Try
     End Sub
 End Class
