@@ -17,6 +17,9 @@ Partial Class Transferhq_IE
         Dim C_idsede As Integer
         ' Set once Errori has resumed at Errori1, so a second error ends the procedure.
         Dim B_Ripreso As Boolean
+        ' Set while the entry's rows (after an edit's delete) are written in one database
+        ' transaction.
+        Dim InTransazione As Boolean
 
         ' Only project ids above 10000001 move C_SedeC to the project's sede. The transfer and
         ' bank rows use 10000001 itself as idprogetto.
@@ -90,8 +93,10 @@ condizione1:
 
         rrcd4.Open(TblOutput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         ' From here on, a failing field assignment or Update jumps to Errori, which shows the
-        ' error instead of the record number.
+        ' error instead of the record number and rolls back the rows already written.
         On Error GoTo Errori
+        cn.BeginTrans()
+        InTransazione = True
         ' A negative gross amount records a reversal.
         If grossbirr.Text < 0 Then GoTo condizione2
 
@@ -342,10 +347,12 @@ condizione1:
             rrcd4.Fields("TassoCambio").Value = 1 / F_TassoRendiconto(StringaValuta(rrcd4.Fields("IdValuta").Value), rrcd4.Fields("DataReport").Value, rrcd4.Fields("idprogettorendiconto").Value)
         End If
         rrcd4.Update()
-' Reached with or without a charge row. It shows the new number and calls P_AggiornaLoco for the
-' global sede before the correction.
+' Reached with or without a charge row. It commits the rows, shows the new number and calls
+' P_AggiornaLoco for the global sede before the correction.
 fine:
         rrcd4.Close()
+        cn.CommitTrans()
+        InTransazione = False
         Numerotransazione.Text = NrTransazione
         MsgBox(S_InfoRcdNr() & NrTransazione)
         P_AggiornaLoco(NrTransazione, Id_SedeGlobale)
@@ -358,7 +365,10 @@ condizione0:
         ' correction.
         On Error GoTo Errori
         ' An edit rewrites the whole entry. Every row of this number for Sede_Passaggio is
-        ' deleted, and the rows are inserted again from the form.
+        ' deleted, and the rows are inserted again from the form, in one transaction that
+        ' Errori rolls back.
+        cn.BeginTrans()
+        InTransazione = True
         TblOutput = "delete FROM PartitaDoppia "
         TblOutput += " WHERE NumeroTransazione = "
         TblOutput &= CDbl(Numerotransazione.Text)
@@ -828,6 +838,8 @@ fine1:
 ' condizione2.
 condizione4:
         On Error GoTo Errori
+        cn.BeginTrans()
+        InTransazione = True
         TblOutput = "delete  FROM PartitaDoppia "
         TblOutput += " WHERE NumeroTransazione = "
         TblOutput &= CDbl(Numerotransazione.Text)
@@ -1072,6 +1084,8 @@ condizione4:
 condizione3:
 Errori1:
         Close_rrcd()
+        If InTransazione Then cn.CommitTrans()
+        InTransazione = False
 
         ' Rounding correction: sums euro deposits minus euro withdrawals for this entry and
         ' sede. The entry is in balance when the sum is 0.
@@ -1169,8 +1183,8 @@ Errori1:
 
         Exit Sub
 
-' After any error the user sees the message, the row being added is dropped, and the correction
-' still runs once on whatever rows were saved.
+' After any error the user sees the message, the row being added is dropped, the rows written are
+' rolled back (an edit keeps the entry as it was), and the correction still runs once.
 Errori:
         MsgBox(Err.Description)
         If B_Ripreso Then Exit Sub
@@ -1178,6 +1192,8 @@ Errori:
         If rrcd4.State <> 0 Then
             If rrcd4.EditMode <> 0 Then rrcd4.CancelUpdate()
         End If
+        If InTransazione Then cn.RollbackTrans()
+        InTransazione = False
         Resume Errori1
 
     End Sub
